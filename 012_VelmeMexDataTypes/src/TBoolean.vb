@@ -1,0 +1,41 @@
+''' <summary>
+''' Class used to implement primitive types with validation and ranges.
+''' </summary>
+Public Class TBoolean
+    Implements ISerializableType, IHasSchemaInfo
+
+    Public Property Value As Boolean = False
+
+    Public Sub New(Optional value As Boolean = False,
+                   Optional serialize As Boolean = True,
+                   Optional OldFieldName As String = "",
+                   Optional Comments As String = "",
+                   Optional Category As String = "",
+                   Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.BooleanCombo,
+                   Optional Format As String = "YesNo",
+                   Optional ResourceFile As String = "")
+        Me.Value = value
+        Me.Serialize = serialize
+
+        ' The range is fixed at 0 to 1 with step 1, one step per state. The Boolean becomes
+        ' the schema default, so True and False wrappers get separate cached schemas.
+        Me.SchemaInfo = SchemaInfo.GetSchemaInfo(value, "", Format, 0, 1, 1, OldFieldName, Comments, , Category, PropertyType, True, ResourceFile)
+
+    End Sub
+
+    Public Property Serialize As Boolean Implements ISerializableType.Serialize
+
+    Public Property SerializedValue As Object Implements ISerializableType.SerializedValue
+        Get
+            Return Value
+        End Get
+        Set(value As Object)
+            ' CBool takes "True" or "False" text or a number, where any nonzero number is
+            ' True. Nothing gives False.
+            Me.Value = CBool(value)
+        End Set
+    End Property
+
+    Public Property SchemaInfo As SchemaInfo Implements IHasSchemaInfo.SchemaInfo
+
+End Class

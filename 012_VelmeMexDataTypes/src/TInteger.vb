@@ -1,0 +1,53 @@
+''' <summary>
+''' Class used to implement primitive types with validation and ranges.
+''' </summary>
+Public Class TInteger
+    Implements ISerializableType, IHasSchemaInfo
+
+    ''' <summary>
+    ''' There is no range check here, so Value may lie outside the schema's Min..Max.
+    ''' </summary>
+    Public Property Value As Integer = 0
+
+    ''' <summary>
+    ''' DisplayZeroValues is always True for integers, because no parameter sets it.
+    ''' </summary>
+    Public Sub New(Optional value As Integer = 0,
+                   Optional symbol As String = "",
+                   Optional Format As String = "",
+                   Optional Min As Object = Decimal.MinValue,
+                   Optional Max As Object = Decimal.MaxValue,
+                   Optional Increment As Object = 1,
+                   Optional OldFieldName As String = "",
+                   Optional Comments As String = "",
+                   Optional serialize As Boolean = True,
+                   Optional Category As String = "",
+                   Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.NumericUpDown,
+                   Optional ResourceFile As String = "")
+
+
+        Me.Value = value
+        Me.Serialize = serialize
+
+
+        ' Create the schema Info portion
+        Me.SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, , Category, PropertyType, True, ResourceFile)
+
+    End Sub
+
+    Public Property Serialize As Boolean Implements ISerializableType.Serialize
+
+    Public Property SerializedValue As Object Implements ISerializableType.SerializedValue
+        Get
+            Return Value
+        End Get
+        Set(value As Object)
+            ' CInt rounds halves to even, so 2.5 becomes 2 and 3.5 becomes 4. It throws
+            ' OverflowException outside the Integer range.
+            Me.Value = CInt(value)
+        End Set
+    End Property
+
+    Public Property SchemaInfo As SchemaInfo Implements IHasSchemaInfo.SchemaInfo
+
+End Class

@@ -1,0 +1,10 @@
+namespace My;
+
+[global::System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "16.4.0.0")]
+[global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Advanced)]
+internal sealed class MySettings : global::System.Configuration.ApplicationSettingsBase
+{
+	private static MySettings defaultInstance = ((MySettings)global::System.Configuration.ApplicationSettingsBase.Synchronized(new MySettings()));
+
+	public static MySettings Default => defaultInstance;
+}

@@ -1,0 +1,6 @@
+''' <summary>
+''' Setup runs through an explicit Initialize call, separate from construction.
+''' </summary>
+Public Interface ILazyInitializable
+    Sub Initialize()
+End Interface

@@ -1,0 +1,16 @@
+Public Class Tooltip
+
+    ''' <summary>
+    ''' Sets the given text as the tooltip of the given control.
+    ''' </summary>
+    ''' <param name="control">The control that gets the tooltip.</param>
+    ''' <param name="text">The text of the tooltip.</param>
+    Public Shared Sub SetTooltip(control As Control, text As String)
+
+        ' Each call creates a separate ToolTip component instead of reusing one.
+        Dim tt As New System.Windows.Forms.ToolTip()
+        tt.SetToolTip(control, text)
+
+    End Sub
+
+End Class

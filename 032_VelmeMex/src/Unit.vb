@@ -1,0 +1,5 @@
+Public Class Unit
+    Public Shared Function FromString(ByVal s As String) As Unit
+
+    End Function
+End Class

@@ -1,0 +1,22 @@
+Imports VelmeMex.Localization
+Imports VelmeMex.WindowsForms
+Imports System.Reflection
+Namespace Applications.WindowsForms
+Public Class frmSplash
+
+    Public Sub New()
+        InitializeComponent()
+        LabelTitle.Text = Application.Current.Label
+        ' The relative path is resolved against the current working directory.
+        BackgroundImage = Image.FromFile("splash-background.jpg")
+
+        Dim Version As Version = Assembly.GetEntryAssembly.GetName.Version
+
+        Dim exeFileInfo As New IO.FileInfo(Assembly.GetEntryAssembly.Location)
+
+        ' Shows major.minor.build, then the executable's creation month and year.
+        LabelVersionInfo.Text = String.Format("v{0}   {1}/{2}", Version.ToString(3), exeFileInfo.CreationTime.Month, exeFileInfo.CreationTime.Year)
+    End Sub
+
+End Class
+End Namespace

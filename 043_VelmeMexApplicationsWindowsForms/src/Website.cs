@@ -1,0 +1,7 @@
+namespace VelmeMex.Applications.WindowsForms.Utilities
+{
+    internal class Website
+    {
+        public const string BaseUrl = "https://www.velmemex.example";
+    }
+}

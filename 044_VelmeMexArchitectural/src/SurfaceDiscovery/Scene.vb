@@ -1,0 +1,121 @@
+Imports System.Linq
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports VelmeMex.Drawings
+Imports VelmeMex.Documents
+Imports System.IO
+Imports VectorDraw.Professional
+Imports VectorDraw.Professional.Components
+Imports VectorDraw.Professional.vdObjects
+Imports VectorDraw.Render
+Imports VelmeMex.Geometry
+Imports VelmeMex.Architectural.Tests.Abbreviations
+Imports VelmeMex.Architectural.Elements
+Imports VelmeMex.Architectural.Sketches
+Imports VelmeMex.Architectural.UI
+
+Namespace SurfaceDiscovery
+Public Class Scene
+    Public Build As Action
+    Public Name As String
+    Public FirstPassSurfaces As Surface()
+    Public FinalSurfaces As Surface()
+    Public BuildingModelPanel As pnlBuildingModel
+    Public Sub New(name As String, build As Action)
+        Me.Name = name
+        Me.Build = build
+    End Sub
+    ''' <summary>
+    ''' This constructor leaves Name and Build unset, and DebugView calls Build.
+    ''' </summary>
+    Public Sub New(panel As pnlBuildingModel)
+        BuildingModelPanel = panel
+    End Sub
+    Public Sub DebugView()
+        ClickBuildingModelRibbonTab
+        ' The building and the 3D document are cleared first, so elements from an earlier scene do
+        ' not mix into this one.
+        prjb.Building.ClearAllElements()
+        pnl.Doc3d.ClearAll()
+        Me.Build.Invoke()
+        Dim f As frmSurfaceDebugger = New frmSurfaceDebugger(bld, Me)
+        f.WindowState = FormWindowState.Maximized
+        f.ShowDialog()
+    End Sub
+    Public Function ToDocSection(document As VelmeMex.Documents.Document) As Section
+        Dim ret As New Section("Scene", Section.PageOrientations.Portrait, Section.PaperSizes.A4, -1)
+        ret.Content.Add(New Paragraph(Name, document.GetStyle(VelmeMex.Documents.Style.StyleType.Heading1), Style.HorizontalAlignments.NotSet))
+        ' This captures whatever is in the panel's 3D document at this point, so the scene must
+        ' already be built.
+        ret.Content.Add(New PDFPage(Me.GetBuilding3d(), New System.Drawing.SizeF(16.0!, 16.0!), 1, 0.0!))
+        ret.Content.Add(New PageBreak())
+
+        Dim d As New RoomSurfaceDiscoverer(bld)
+        ' FinalSurfaces must be filled here, before GetSurfaces3d and GetSurfacesTable, because
+        ' both read it.
+        Me.FinalSurfaces = d.Discover.Surfaces.ToArray
+        ret.Content.Add(New PDFPage(Me.GetSurfaces3d(), New System.Drawing.SizeF(16.0!, 16.0!), 1, 0.0!))
+        ret.Content.Add(GetSurfacesTable)
+        Return ret
+    End Function
+    Private Function GetBuilding3d() As String
+        pnl.SetViewType3D(VelmeMex.Drawings.ViewTypes3D.SE_Iso)
+        SetCameraPosition(pnl.Doc3d)
+
+        Dim northAngle = New NorthAngle(New VelmeMex.Geometry.Point(10, 10), 1, bld.ActiveFloor)
+        Dim nas As Sketch = Sketcher2D.GetNorthAngleSketch(pnl.Doc3d, northAngle, False, "Greek")
+        ' The north marker stays in the panel's document after the export.
+        pnl.Doc3d.Model.Entities.AddItems(nas.Figures.ToArray)
+
+        Dim path As String = IO.Path.GetTempFileName.Replace(".tmp", ".pdf")
+        pnl.Doc3d.SaveAs(path)
+        Return path
+    End Function
+    Private Function GetSurfaces3d() As String
+        Dim document As New vdDocumentComponent
+        Dim sketcher As New SurfaceSketcher(document.Document, bld, SurfaceDomain.Heating)
+        Dim figs() As vdPrimaries.vdFigure = FinalSurfaces.SelectMany(Function(s) sketcher.Sketch(s)).ToArray
+        document.Document.Model.Entities.AddItems(figs)
+        SetCameraPosition(document.Document)
+        document.Document.RenderMode = vdRender.Mode.Render
+
+        Dim path As String = IO.Path.GetTempFileName.Replace(".tmp", ".pdf")
+        document.Document.SaveAs(path)
+        Return path
+    End Function
+    Private Sub SetCameraPosition(document As vdObjects.vdDocument)
+        document.ActiveLayOut.BkColorEx = Color.White
+        ' Zooming to extents first means the camera is aimed at the midpoint of the current entity
+        ' bounds.
+        document.ZoomExtents
+        Dim mp As VectorDraw.Geometry.gPoint = Drawings.Document.GetEntitiesBoundingBox(document).MidPoint
+        Dim cameraPoint As VectorDraw.Geometry.gPoint = mp.Polar(5, 10)
+        ' The camera is placed 5 units above the midpoint, so the scene is viewed from above at an
+        ' angle.
+        cameraPoint.z = mp.z + 5
+        document.CommandAction.LookAt(cameraPoint, mp)
+    End Sub
+    Private Function GetSurfacesTable() As Table
+        ' There are eight column widths for the eight headers. Every row must add exactly eight
+        ' cells, or the columns shift.
+        Dim t As Table = New Table(New List(Of Single) From {1, 2.5, 1, 3, 3, 3, 2, 1.5})
+
+        t.AddCells(New String() {"α/α", "Δωμάτιο", "Label", "Τύπος", "Στοιχείο", "Επιφάνεια", "Επαφή", "Προσ/μός"})
+
+        ' With no surfaces, only the header row is produced.
+        For i As Integer = 0 To Me.FinalSurfaces.Length - 1 Step 1
+            t.AddCell((i + 1).ToString)
+            t.AddCell(FinalSurfaces(i).Room.Name)
+            t.AddCell(FinalSurfaces(i).Label)
+            t.AddCell(FinalSurfaces(i).GetType.Name)
+            t.AddCell(FinalSurfaces(i).Element.Name)
+            ' N2 rounds to two decimals, so an area of 12.3456 becomes "12.35".
+            t.AddCell(FinalSurfaces(i).Area.ToString("N2"))
+            t.AddCell(FinalSurfaces(i).ContactType.ToString)
+            ' N0 shows whole degrees, so an angle of 89.6 becomes "90".
+            t.AddCell(FinalSurfaces(i).AngleDegrees.ToString("N0"))
+        Next
+        Return t
+    End Function
+End Class
+End Namespace

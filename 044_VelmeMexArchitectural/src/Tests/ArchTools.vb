@@ -1,0 +1,58 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Applications.WindowsForms
+Imports VelmeMex.Architectural.Elements
+Imports VelmeMex.Geometry
+Imports VelmeMex.Tests
+Imports VelmeMex.WindowsForms.Toolsets
+
+Namespace Tests
+
+<TestClass>
+Public Class ArchTools
+
+	''' <summary>
+	''' Initialize test bed.
+	''' </summary>
+	''' <param name="tc">The test context instance to be set.</param>
+	<ClassInitialize>
+	Public Shared Sub Initialize(tc As TestContext)
+		Call TestBed.Initialize(tc, True)
+	End Sub
+
+	<TestInitialize>
+	Public Sub Init()
+		Call ClearBuilding()
+	End Sub
+
+	<TestMethod>
+	Public Sub ActivateAllTools_ClickAFewPoints()
+		frm.ClickBuildingModelRibbonTab()
+		Dim origElements = bld.Elements.ToList
+		' Only visible state buttons whose key ends in "Tool" are exercised.
+		Dim tools As List(Of StateButton) = pnl.ToolSet.GetTools(True, True, True).Where(Function(tool) tool.Key.EndsWith("Tool")). _
+			  OfType(Of StateButton)().Where(Function(t) t.Visible).ToList()
+		For Each tool In tools
+			frm.ClickRibbonButton(tool.Key)
+			' Key and active tool name are compared case-insensitively, so each ribbon click must
+			' activate the tool it names.
+			Assert.AreEqual(tool.Key.ToLowerInvariant, pnl.ActiveTool.Name.ToLowerInvariant)
+			pnl.Editor2dClick(Point.Zero)  'Maybe Right click is necessary for finishing/restart a tool or Escape
+			pnl.Editor2dClick(New Point(1, 3))
+			' Random coordinates change every run, so a failure here may not recur at the same
+			' points.
+			pnl.Editor2dClick(Point.GetRandom(100, 100))
+			pnl.SimulateViewActionMouseUp()
+			pnl.Editor2dMouseDownMoveMouseUp_ToSimulateMove(Point.GetRandom(100, 100), Point.GetRandom(100, 100))
+		Next
+		Dim arrowTool = ClickArrowTool()
+		Dim count = 1
+		' The test returns only after the view action clears.
+		While arrowTool.ViewAction 'ArrowTool is restarted automatically after viewAction is completed for moving/copying
+			System.Threading.Thread.Sleep(100) 'Wait for thread actions according to undoSystem
+			count += 1
+		End While
+	End Sub
+
+End Class
+
+End Namespace

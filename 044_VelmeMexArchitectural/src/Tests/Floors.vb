@@ -1,0 +1,62 @@
+Imports Microsoft.VisualStudio.Testtools.UnitTesting
+Imports VelmeMex.Tests
+Imports VelmeMex.Applications.MainForms
+Imports VelmeMex.Drawings
+Imports VelmeMex.Applications
+
+Namespace Tests
+<TestClass()>
+Public Class Floors
+
+    <ClassInitialize()>
+    Public Shared Sub Initialize(ByVal tc As TestContext)
+        '----------------------------------------------------------------
+        ' ΣΥΓΚΕΝΤΡΩΤΙΚΗ ΡΟΥΤΙΝΑ
+        TestBed.Initialize(tc, True)
+        '----------------------------------------------------------------
+    End Sub
+
+    <TestMethod()>
+    Public Sub AddRemove()
+        ' Reset gives every run the same starting building, so the counts below do not depend on
+        ' other tests.
+        TestBed.Current.Reset()
+        Dim frm = TestBed.Current.mainForm
+        frm.ClickRibbonTab("TabModel")
+        frm.ClickRibbonButton("AddFloor")
+        frm.ClickRibbonButton("AddFloor")
+        frm.ClickRibbonButton("AddFloor")
+        Dim prj = CType(TestBed.Current.project, IProjectWithBuilding)
+        ' Reset leaves one floor, so three AddFloor clicks give 4.
+        Assert.AreEqual(4, prj.Building.Floors.Count)
+
+        frm.ClickRibbonButton("RemoveFloor")
+        Assert.AreEqual(3, prj.Building.Floors.Count)
+
+    End Sub
+
+    <TestMethod()>
+    Public Sub NewFloorName()
+        VelmeMex.Tests.Abbreviations.Reset()
+        VelmeMex.Tests.Abbreviations.frm.ClickBuildingModelRibbonTab()
+        ' The expected names below do not follow the name given to the active floor.
+        Abbreviations.bld.ActiveFloor.Name = ("ΕΡΓΟΣΤΑΣΙΟ")
+        VelmeMex.Tests.Abbreviations.frm.ClickRibbonButton("AddFloor")
+        ' The expected text depends on the current UI language, English or Greek.
+        Assert.AreEqual(SimpleLocalization.L("1st Floor", "1ος Όροφος"), Abbreviations.bld.ActiveFloor.Name)
+        Abbreviations.bld.ActiveFloor.Name = "Τ.Κ.Η.02.2"
+        VelmeMex.Tests.Abbreviations.frm.ClickRibbonButton("AddFloor")
+        Assert.AreEqual(SimpleLocalization.L("Floor 3", "Όροφος 3"), Abbreviations.bld.ActiveFloor.Name)
+    End Sub
+
+
+    <TestMethod()>
+    <Ignore("TODO. Πρέπει να προσομοιώσω πιο αληθινά την αλλαγή τιμής στο PropertyGrid και να μην τρέχω κατευθείαν την ProcessValueChanged")>
+    Public Sub SetNegativeFloorHeight()
+        VelmeMex.Tests.Abbreviations.frm.ClickBuildingModelRibbonTab()
+        Abbreviations.SetPropertyGridValue("Height", 0.1)
+        Dim h = Abbreviations.bld.ActiveFloor.Height
+    End Sub
+
+End Class
+End Namespace

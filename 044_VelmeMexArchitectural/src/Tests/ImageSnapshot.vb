@@ -1,0 +1,36 @@
+Namespace Tests
+Public Class ImageSnapshot
+    Dim filename As String
+
+    Public Sub New(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal nameWithoutDirAndExtensions As String)
+        filename = IO.Path.Combine(VelmeMex.Tests.TestBed.Current.GetTempImagesFolder(), nameWithoutDirAndExtensions) & ".png"
+        If Not IO.Directory.Exists(VelmeMex.Tests.TestBed.Current.GetTempImagesFolder()) Then
+            IO.Directory.CreateDirectory(VelmeMex.Tests.TestBed.Current.GetTempImagesFolder())
+        End If
+        document.ActiveLayOut.BkColorEx = Color.White
+        document.ZoomExtents()
+        Dim bb = Drawings.Document.GetEntitiesBoundingBox(document)
+        Dim m = bb.MidPoint
+        ' The camera sits 10 units from the centre at 45 degrees in plan and 5 units up, looking
+        ' back at it.
+        Dim p = m.Polar(Math.PI / 4.0, 10)
+        p.z = 5.0
+        document.CommandAction.LookAt(p, m)
+        Dim succeded = document.SaveAs(filename)
+        If Not succeded Then
+            Throw New Exception("Could not take snapshot")
+        End If
+    End Sub
+
+    Public Sub Show()
+        Process.Start(filename)
+    End Sub
+
+    Public Function ToImage() As Image
+        ' The file stays locked while the returned image is alive, so dispose it before saving
+        ' again.
+        Return Image.FromFile(filename)
+    End Function
+
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Imports VelmeMex
+Namespace Global.ColorsConstants
+
+End Namespace

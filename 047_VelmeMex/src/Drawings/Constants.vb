@@ -1,0 +1,219 @@
+Namespace Drawings
+Public Class Constants
+
+  ''' <summary>
+  ''' Entry order fixes the 1-based FilterIndex a file dialog reports, so inserting or reordering
+  ''' entries changes which index maps to which format.
+  ''' </summary>
+  Public Const AutoCADFileDialogFilter As String = "DWG 2013 (*.dwg)|*.dwg|DWG 2010 (*.dwg)|*.dwg|DWG 2007 (*.dwg)|*.dwg|DWG 2004 (*.dwg)|*.dwg|DWG 2000 (*.dwg)|*.dwg|DWG 12 (*.dwg)|*.dwg|DXF 2013 (*.dxf)|*.dxf|DXF 2010 (*.dxf)|*.dxf|DXF 2004 (*.dxf)|*.dxf|DXF 2000 (*.dxf)|*.dxf|DXF 12 (*.dxf)|*.dxf|Google Sketchup (*.skp)|*.skp|BMP (*.bmp)|*.bmp|GIF (*.gif)|*.gif|JPG (*.jpg)|*.jpg|TIF (*.tif)|*.tif|PNG (*.png)|*.png|ICO (*.ico)|*.ico|PDF (*.pdf)|*.pdf|VDF (*.vdf)|*.vdf"
+  Public Const DWG_DXF_FileDialogFilter As String = "DWG 2013 (*.dwg)|*.dwg|DWG 2010 (*.dwg)|*.dwg|DWG 2007 (*.dwg)|*.dwg|DWG 2004 (*.dwg)|*.dwg|DWG 2000 (*.dwg)|*.dwg|DWG 12 (*.dwg)|*.dwg|DXF 2013 (*.dxf)|*.dxf|DXF 2010 (*.dxf)|*.dxf|DXF 2004 (*.dxf)|*.dxf|DXF 2000 (*.dxf)|*.dxf|DXF 12 (*.dxf)|*.dxf"
+
+  Public Const AutoCADFileDialogFilter_old2 As String = "DWG 2013 (*.dwg)|*.dwg|DWG 2010 (*.dwg)|*.dwg|DWG 2007 (*.dwg)|*.dwg|DWG 2004 (*.dwg)|*.dwg|DWG 2000 (*.dwg)|*.dwg|DWG 12 (*.dwg)|*.dwg|DXF 2013 (*.dxf)|*.dxf|DXF 2010 (*.dxf)|*.dxf|DXF 2004 (*.dxf)|*.dxf|DXF 2000 (*.dxf)|*.dxf|DXF 12 (*.dxf)|*.dxf|Google Sketchup (*.skp)|*.skp|JPG (*.jpg)|*.jpg|PNG (*.png)|*.png"
+
+
+
+  ''' <summary>
+  ''' None is -1, so an unset field of this type holds 0 and reads as Solid. Brick3 and Floor2 share
+  ''' 10, and ToGround and Cross share 36, so a stored value cannot tell those names apart.
+  ''' </summary>
+  Public Enum Hatches
+    None = -1
+    Solid = 0
+    Roof1 = 38
+    Roof2 = 27
+    Brick1 = 32
+    Brick2 = 33
+    Brick3 = 10
+    Brick4 = 55
+    Brick5 = 45
+    Ceiling1 = 50
+    Ceiling2 = 37
+    ToGround = 36
+    Pilotis = 42
+    FloorAboveBasement1 = 35
+    FloorAboveBasement2 = 61
+    FloorAboveBasement3 = 62
+    Concrete1 = 05
+    Concrete2 = 12
+    Concrete3 = 14
+    Floor1 = 08
+    Floor2 = 10
+    Floor3 = 17
+    DiagonalB = 5
+    DiagonalF = 6
+    Cross = 36
+
+  End Enum
+
+  ''' <summary>
+  ''' Members start at 1, so a default value of 0 matches no member.
+  ''' </summary>
+  Public Enum FanLocationSide
+    FrontSide = 1
+    TopSide = 2
+  End Enum
+
+  ''' <summary>
+  ''' Directions are angles in radians, counterclockwise from the positive X axis: right 0, up PI/2,
+  ''' left PI, down 3PI/2.
+  ''' </summary>
+  Public Const MOVE_RIGHT = 0
+  Public Const MOVE_UP = System.Math.PI / 2
+  Public Const MOVE_LEFT = System.Math.PI
+  Public Const MOVE_DOWN = 1.5 * System.Math.PI
+
+
+  ''' <summary>
+  ''' An unset field holds 0, which is Red rather than ByLayer or ByBlock. Lime and LightGreen share
+  ''' 80.
+  ''' </summary>
+  Public Enum PenColors
+    ByLayer = -2
+    ByBlock = -1
+    Red = 0
+    Yellow = 1
+    Green = 2
+    Cyan = 3
+    Blue = 4
+    Magenta = 5
+    White = 6
+    DarkGrey = 7
+    Grey = 8
+    Black = 249
+    Lime = 80
+    Violet = 211
+    Pink = 10
+    Orange = 30
+    LightYellow = 50
+    LightGreen = 80
+    LightBlue = 150
+    LightPurple = 190
+
+  End Enum
+
+  ''' <remarks>
+  ''' 07/15/2010 not used at the moment, not consistent with section 3.3 from white paper
+  ''' </remarks>
+  Public Enum LineTypes_OLD
+    Solid = 0
+    Dashed = 1
+    End Enum
+
+  ''' <remarks>
+  ''' 07/15/2010 version used after section 3.3 from white paper confirmation
+  ''' </remarks>
+  Public Enum LineTypes
+    ''' <summary>
+    ''' No explicit values, so each member's number is its position from 0 (CENTER 0, INVISIBLE 31);
+    ''' inserting or reordering members renumbers stored values.
+    ''' </summary>
+    CENTER
+    DASHDOT
+    DASHED
+    HIDDEN
+    HIDDEN2
+    BORDER
+    BORDER2
+    BORDERX2
+    CENTER2
+    CENTERX2
+    DASHDOT2
+    DASHDOTX2
+    DASHED2
+    DASHEDX2
+    DIVIDE
+    DIVIDE2
+    DIVIDEX2
+    DOT
+    DOT2
+    DOTX2
+    HIDDENX2
+    PHANTOM
+    PHANTOM2
+    PHANTOMX2
+    SOLID
+    BYLAYER
+    BYBLOCK
+    DASHED0
+    DOT0
+    DASHDOT0
+    DASHDOTDOT0
+    INVISIBLE
+  End Enum
+
+
+#Region "Enum PaperSize "
+  ''' <summary>
+  ''' Numbered by position, A4 = 0 through Custom = 5, so A4 is the default and reordering changes
+  ''' stored values.
+  ''' </summary>
+  Public Enum PaperSize
+    A4
+    A3
+    A2
+    A1
+    A0
+    Custom
+  End Enum
+#End Region
+
+#Region "Enum PaperOrientation "
+  Public Enum PaperOrientation
+    Landscape
+    Portrait
+  End Enum
+#End Region
+
+  Public Enum Justify
+    Aligned = 103
+    Center = 6
+    Fit = 105
+    Left = 0
+    Right = 2
+
+
+  End Enum
+
+  ''' <summary>
+  ''' DWG and DXF members share one numbering; a value repeated across the groups would make two
+  ''' versions indistinguishable.
+  ''' </summary>
+  Public Enum AutoCADVersions
+
+    DWG2013 = 11
+    DWG2010 = 10
+    DWG2007 = 9
+    DWG2004 = 8
+    DWG2000 = 7
+    DWG12 = 6
+
+    DXF2010 = 12
+    DXF2013 = 13
+    DXF2004 = 1
+    DXF2000 = 2
+    DXF12 = 3
+
+  End Enum
+
+  Public Enum LineIntersectionOption
+    ''' <summary>
+    ''' Consider both lines as infinite
+    ''' </summary>
+    ExtendBoth = 0
+    ''' <summary>
+    ''' Consider only the first lines as infinite
+    ''' </summary>
+    ExtendLine1 = 1
+    ''' <summary>
+    ''' Consider only the second lines as infinite
+    ''' </summary>
+    ExtendLine2 = 2
+    ''' <summary>
+    ''' Do not consider any line as infinite
+    ''' </summary>
+    DoNotExtend = 3
+  End Enum
+
+
+End Class
+End Namespace

@@ -1,0 +1,159 @@
+Namespace Drawings
+''' <summary>
+''' Values are explicit and not contiguous. Source order does not follow numeric order: ArrowDot is
+''' 43 but is listed second, and 19, 22 to 29, 32 to 39 and 44 have no member. Keep existing numbers
+''' unchanged when adding members, and check any integer before casting it to this type.
+''' </summary>
+Public Enum CursorType       
+'
+' Summary:
+'     No cursor
+    NoCursor = 0
+
+    '
+    ' Summary:
+    '     Arrow cursor. Standard pointing cursor of Windows.
+    Arrow = 1
+
+    '
+    ' Summary:
+    '     Arrow cursor with dot.
+    ArrowDot = 43
+
+    '
+    ' Summary:
+    '     Pencil cursor.
+    Pencil = 2
+
+    '
+    ' Summary:
+    '     Magnet cursor.
+    Magnet = 3
+
+    '
+    ' Summary:
+    '     Keyboard cursor.
+    Keyboard = 4
+
+    '
+    ' Summary:
+    '     Map cursor.(4 Ways)
+    Move4Ways = 5
+
+    '
+    ' Summary:
+    '     Undefined
+    Undefined = 6
+
+    '
+    ' Summary:
+    '     Walk or Pedestrian cursor.
+    Walk = 7
+
+    '
+    ' Summary:
+    '     Moving an object.
+    MovingObject = 8
+
+    '
+    ' Summary:
+    '     Over a grip.
+    OverGrip = 9
+
+    '
+    ' Summary:
+    '     Zoom window.
+    ZoomWindow = 10
+
+    '
+    ' Summary:
+    '     Pan cursor.
+    Pan = 11
+
+    '
+    ' Summary:
+    '     An opened hand cursor.
+    PanOn = 12
+
+    '
+    ' Summary:
+    '     Text cursor.
+    Text = 13
+
+    '
+    ' Summary:
+    '     Checked cursor.
+    Check = 14
+
+    '
+    ' Summary:
+    '     A window cursor.
+    Window = 15
+
+    '
+    ' Summary:
+    '     A door cursor.
+    Door = 16
+
+    '
+    ' Summary:
+    '     A polyfill cursor.
+    PolyFill = 17
+
+    '
+    ' Summary:
+    '     Invalid position of a selection.
+    Invalid = 18
+
+    '
+    ' Summary:
+    '     Size cursor. Arrows to N-S-W-E directions.
+    SizeNESW = 20
+
+    '
+    ' Summary:
+    '     Size cursor. Arrows to N-W-S-E directions.
+    SizeNWSE = 21
+
+    '
+    ' Summary:
+    '     Arrow cursor with + simbol in it.
+    ArrowPlus = 30
+
+    '
+    ' Summary:
+    '     Arrow cursor with - simbol in it.
+    ArrowMinus = 31
+
+    '
+    ' Summary:
+    '     Zoom - to the + direction cursor.
+    ZoomIn = 40
+
+    '
+    ' Summary:
+    '     Zoom - to the - direction cursor.
+    ZoomOut = 41
+
+    '
+    ' Summary:
+    '     Apart cursor.
+    Apart = 42
+
+    '
+    ' Summary:
+    '     Forbidden cursor.
+    Forbidden = 45
+
+    '
+    ' Summary:
+    '     Rotate cursor.
+    Rotate = 46
+
+    '
+    ' Summary:
+    '     Plus cursor.
+    Add = 47
+End Enum
+
+End Namespace

@@ -1,0 +1,56 @@
+Public Enum LoadTypes
+    Lighting = 0
+    Sockets = 1
+    Motor = 2
+    SubPanel = 3
+    Capacitor = 4
+    ''' <summary>
+    ''' Values are explicit and 5 is not a member, so a count or index can't be cast to
+    ''' LoadTypes.
+    ''' </summary>
+    Metering_Devices = 6
+End Enum
+
+Public Enum PaperSize
+    A3 = 0
+    A2 = 1
+    A1 = 2
+    A0 = 3
+    FromUser = 4
+End Enum
+
+Public Enum PaperLegend
+    A4LandscapeBottomLegend = 0
+    A4LandscapeRightLegend = 1
+    A4PortraitBottomLegend = 2
+    A4PortraitRightLegend = 3
+End Enum
+
+Public Enum PhaseNos
+    L1 = 1
+    L2 = 2
+    L3 = 3
+    ''' <summary>
+    ''' L123 is 0, so an unset PhaseNos reads as L123, not L1.
+    ''' </summary>
+    L123 = 0
+End Enum
+
+Public Enum Stab_Rows_Distance
+    is_125_mm = 0
+    is_150_mm = 1
+End Enum
+
+Public Enum Starters
+    DOL = 0
+    StarDelta = 1
+    Reverse = 2
+    Dahlander = 3
+End Enum
+
+Public Enum NodeTypeID
+    LowVoltage = 0
+    MediumVoltage = 1
+    DCBox = 2
+    ACBox = 3
+End Enum

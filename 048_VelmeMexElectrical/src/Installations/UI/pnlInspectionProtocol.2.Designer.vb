@@ -1,0 +1,74 @@
+Namespace Installations.UI
+    Partial Class pnlInspectionProtocol
+        Inherits System.Windows.Forms.UserControl
+
+        Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+        Friend WithEvents MyTree As System.Windows.Forms.TreeView
+        Protected WithEvents GridCircuits As Infragistics.Win.UltraWinGrid.UltraGrid
+        Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+        Friend WithEvents VD As VectorDraw.Professional.Control.VectorDrawBaseControl
+        Friend WithEvents SplitContainer3 As System.Windows.Forms.SplitContainer
+        Friend WithEvents tbcInspectionProtocol As Infragistics.Win.UltraWinTabControl.UltraTabControl
+        Friend WithEvents UltraTabSharedControlsPage1 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+        Friend WithEvents TabProtocol As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+        Friend WithEvents TabVisualCheck As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+        Friend WithEvents TabTests As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+        Friend WithEvents TabGrounding As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+        Friend WithEvents TextOPTICAL_CHECK_REMARKS As System.Windows.Forms.TextBox
+        Friend WithEvents LabelVisualNotes As System.Windows.Forms.Label
+        Friend WithEvents GroupOpticalChecksOLD As System.Windows.Forms.GroupBox
+        Friend WithEvents TextTESTING_CHECK_REMARKS As System.Windows.Forms.TextBox
+        Friend WithEvents GroupTestingChecksOLD As System.Windows.Forms.GroupBox
+        Friend WithEvents LabelTestNotes As System.Windows.Forms.Label
+        Friend WithEvents TabMeasurements As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+        Friend WithEvents ButtonLoad As System.Windows.Forms.Button
+        Friend WithEvents ButtonClear As System.Windows.Forms.Button
+        Friend WithEvents GridMeasurements As Infragistics.Win.UltraWinGrid.UltraGrid
+        Friend WithEvents LabelNo As System.Windows.Forms.Label
+        Friend WithEvents LabelGood As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical112 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical111 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical110 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical19 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical18 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical17 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical16 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical15 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical14 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical13 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical12 As System.Windows.Forms.Label
+        Friend WithEvents LabelOptical11 As System.Windows.Forms.Label
+        Friend WithEvents CheckBoxOptical12No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical12Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical11No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical11Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical10No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical10Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical9No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical9Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical8No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical8Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical7No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical7Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical6No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical6Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical5No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical5Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical4No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical4Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical3No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical3Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical2No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical2Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical1No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxOptical1Yes As System.Windows.Forms.CheckBox
+        Friend WithEvents LabelTest26 As System.Windows.Forms.Label
+        Friend WithEvents LabelTest25 As System.Windows.Forms.Label
+        Friend WithEvents LabelTest24 As System.Windows.Forms.Label
+        Friend WithEvents LabelTest23 As System.Windows.Forms.Label
+        Friend WithEvents LabelTest22 As System.Windows.Forms.Label
+        Friend WithEvents LabelTest21 As System.Windows.Forms.Label
+        Friend WithEvents CheckBoxTesting6No As System.Windows.Forms.CheckBox
+        Friend WithEvents CheckBoxTesting6Yes As System.Windows.Forms.CheckBox
+    End Class
+End Namespace

@@ -1,0 +1,75 @@
+Namespace Installations.UI
+Partial Class pnlInspectionProtocol
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents CheckBoxTesting5No As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting5Yes As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting4No As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting4Yes As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting3No As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting3Yes As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting2No As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting2Yes As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting1No As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxTesting1Yes As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelNo1 As System.Windows.Forms.Label
+    Friend WithEvents LabelGood1 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox31 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox35 As System.Windows.Forms.GroupBox
+    Friend WithEvents LabelMeasurmentNotes As System.Windows.Forms.Label
+    Friend WithEvents TextMEASURMENT_REMARKS As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
+    Friend WithEvents OptEarthTypeIndex2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptEarthTypeIndex1 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptEarthTypeIndex0 As System.Windows.Forms.RadioButton
+    Friend WithEvents LabelEarthResistance As System.Windows.Forms.Label
+    Friend WithEvents LabelMeasurmentNotes2 As System.Windows.Forms.Label
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextEARTH_RESISTANCE As System.Windows.Forms.NumericUpDown
+    Friend WithEvents btnVisualCheckToLib As System.Windows.Forms.Button
+    Friend WithEvents btnVisualCheckFromLib As System.Windows.Forms.Button
+    Friend WithEvents btnTestsToLib As System.Windows.Forms.Button
+    Friend WithEvents btnTestsFromLib As System.Windows.Forms.Button
+    Friend WithEvents btnMesurments35ToLib As System.Windows.Forms.Button
+    Friend WithEvents btnMesurments35FromLib As System.Windows.Forms.Button
+    Friend WithEvents btnMesurments31ToLib As System.Windows.Forms.Button
+    Friend WithEvents btnMesurments31FromLib As System.Windows.Forms.Button
+    Friend WithEvents LabelSymbol2 As System.Windows.Forms.Label
+    Friend WithEvents CheckShowCableWithZeroLength As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupNewProtocol As System.Windows.Forms.GroupBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox41 As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupOldProtocol As System.Windows.Forms.GroupBox
+    Friend WithEvents CheckAcceptance As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckNoErrors As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckSecond As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckInitial As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents CheckBox40 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox39 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckChangeCategory As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupStandardUsedFotEHE As System.Windows.Forms.GroupBox
+    Friend WithEvents OptAccordingToIndex2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptAccordingToIndex0 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptAccordingToIndex1 As System.Windows.Forms.RadioButton
+    Friend WithEvents TextBox_No As System.Windows.Forms.TextBox
+    Friend WithEvents LabelProtocolNo As System.Windows.Forms.Label
+    Friend WithEvents GroupOpticalChecksNEW As System.Windows.Forms.GroupBox
+    Friend WithEvents LabelOpticalCheck1 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxOptical1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents LabelOpticalCheck15 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxOptical15 As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelOpticalCheck14 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxOptical14 As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelOpticalCheck13 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxOptical13 As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelOpticalCheck12 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxOptical12 As System.Windows.Forms.CheckBox
+    Friend WithEvents LabelOpticalCheck11 As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxOptical11 As System.Windows.Forms.CheckBox
+End Class
+End Namespace

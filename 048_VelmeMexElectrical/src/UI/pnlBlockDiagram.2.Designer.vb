@@ -1,0 +1,79 @@
+Namespace UI
+Partial Class pnlBlockDiagram
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents cmnuVDraw As ContextMenuStrip
+    Friend WithEvents cmnuZoomExtends As ToolStripMenuItem
+    Friend WithEvents cmnuZoomWindow As ToolStripMenuItem
+    Friend WithEvents cmnuZoomIn As ToolStripMenuItem
+    Friend WithEvents cmnuZoomOut As ToolStripMenuItem
+    Friend WithEvents cmnuZoomPrevious As ToolStripMenuItem
+    Friend WithEvents cmnuPan As ToolStripMenuItem
+    Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
+    Friend WithEvents GroupBlockDiagramOptions As GroupBox
+    Friend WithEvents GroupExtraOptions As GroupBox
+    Friend WithEvents CheckIncomerMaterials As CheckBox
+    Friend WithEvents ButtonSelectNone As Button
+    Friend WithEvents ButtonSelectAll As Button
+    Friend WithEvents CheckIkmax As CheckBox
+    Friend WithEvents CheckPower As CheckBox
+    Friend WithEvents CheckDU As CheckBox
+    Friend WithEvents CheckIz As CheckBox
+    Friend WithEvents CheckIr As CheckBox
+    Friend WithEvents CheckIb As CheckBox
+    Friend WithEvents CheckLength As CheckBox
+    Friend WithEvents CheckIn As CheckBox
+    Friend WithEvents CheckDrawSiblings As CheckBox
+    Friend WithEvents GroupTextHeights As GroupBox
+    Friend WithEvents NumericUpDown6 As NumericUpDown
+    Friend WithEvents LabelSymbolH3 As Label
+    Friend WithEvents LabelSymbolText As Label
+    Friend WithEvents NumericUpDown3 As NumericUpDown
+    Friend WithEvents LabelSymbolH1 As Label
+    Friend WithEvents NumericUpDown2 As NumericUpDown
+    Friend WithEvents LabelSymbolDY As Label
+    Friend WithEvents Text6 As NumericUpDown
+    Friend WithEvents LabelACSource As Label
+    Friend WithEvents GroupInverterDiagram As GroupBox
+    Friend WithEvents Label204 As Label
+    Friend WithEvents LabelSymbolW4 As Label
+    Friend WithEvents NumericUpDown21 As NumericUpDown
+    Friend WithEvents Label203 As Label
+    Friend WithEvents LabelSymbolW3 As Label
+    Friend WithEvents NumericUpDown20 As NumericUpDown
+    Friend WithEvents Label201 As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents Label41 As Label
+    Friend WithEvents Label42 As Label
+    Friend WithEvents Label43 As Label
+    Friend WithEvents Label44 As Label
+    Friend WithEvents LabelSymbolDY4 As Label
+    Friend WithEvents NumericUpDown18 As NumericUpDown
+    Friend WithEvents LabelSymbolDY2A As Label
+    Friend WithEvents NumericUpDown15 As NumericUpDown
+    Friend WithEvents LabelSymbolDY1 As Label
+    Friend WithEvents LabelSymbolDY3 As Label
+    Friend WithEvents NumericUpDown16 As NumericUpDown
+    Friend WithEvents NumericUpDown17 As NumericUpDown
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents LabelSymbolDX4 As Label
+    Friend WithEvents NumericUpDown19 As NumericUpDown
+    Friend WithEvents Label34 As Label
+    Friend WithEvents LabelSymbolDX3 As Label
+    Friend WithEvents NumericUpDown13 As NumericUpDown
+    Friend WithEvents Label33 As Label
+    Friend WithEvents Label31 As Label
+    Friend WithEvents Label32 As Label
+    Friend WithEvents LabelSymbolDX2 As Label
+    Friend WithEvents NumericUpDown10 As NumericUpDown
+    Friend WithEvents LabelSymbolDX1 As Label
+    Friend WithEvents NumericUpDown14 As NumericUpDown
+    Friend WithEvents Label202 As Label
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents Label53 As Label
+    Friend WithEvents Label52 As Label
+    Friend WithEvents Label51 As Label
+    Friend WithEvents NumericUpDown7 As NumericUpDown
+End Class
+
+End Namespace

@@ -1,0 +1,69 @@
+Namespace UI
+Partial Public Class pnlCircuits
+  Inherits System.Windows.Forms.UserControl
+
+  Protected WithEvents GridCircuits As Infragistics.Win.UltraWinGrid.UltraGrid
+  Friend WithEvents DBGrid2Aux As Infragistics.Win.UltraWinGrid.UltraDropDown
+  Friend WithEvents DBGrid1Aux As Infragistics.Win.UltraWinGrid.UltraDropDown
+  Friend WithEvents ContextMenuCircuits As System.Windows.Forms.ContextMenuStrip
+  Friend WithEvents cmnuInsertCircuit As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuDeleteCircuit As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents cmnuCutCircuit As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuCopyCircuit As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuPasteCircuit As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuInsertBusBar As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuDeleteBusBar As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuCutBusBar As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuCopyBusBar As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuPasteBusBar As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuAddCoupler As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents ToolStripSeparatorCables As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents cmnuCreateSubPanelsLoads As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents pnlCircuitOptions As System.Windows.Forms.Panel
+  Friend WithEvents GroupBusBarOptions As System.Windows.Forms.GroupBox
+  Friend WithEvents pnlBusBarOptions As System.Windows.Forms.Panel
+  Friend WithEvents LabelBusBarName As System.Windows.Forms.Label
+  Friend WithEvents TextBoxBusbarName As System.Windows.Forms.TextBox
+  Friend WithEvents GroupMediumVoltageCircuit As System.Windows.Forms.GroupBox
+  Friend WithEvents LabelMediumVoltageSubNode As System.Windows.Forms.Label
+  Friend WithEvents CbMediumVoltageSubNode As System.Windows.Forms.ComboBox
+  Friend WithEvents cbBusbarPhases As System.Windows.Forms.ComboBox
+  Friend WithEvents cmnuCableProperies As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+  Friend WithEvents ContextMenuCables As System.Windows.Forms.ContextMenuStrip
+  Friend WithEvents cmnuImgCableReport As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuImgCableData As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cmnuImgCableProperties As System.Windows.Forms.ToolStripMenuItem
+  Friend WithEvents cbBusbarPhaseNo As System.Windows.Forms.ComboBox
+  Friend WithEvents GroupInstallationMethod As System.Windows.Forms.GroupBox
+  Friend WithEvents PictureGrouping As System.Windows.Forms.PictureBox
+  Friend WithEvents Label1 As System.Windows.Forms.Label
+  Friend WithEvents cbMVLoadType As System.Windows.Forms.ComboBox
+  Friend WithEvents LabelMVLoadType As System.Windows.Forms.Label
+  Friend WithEvents GroupPVStringProperties As System.Windows.Forms.GroupBox
+  Friend WithEvents NumericUpDown4 As System.Windows.Forms.NumericUpDown
+  Friend WithEvents Label3 As System.Windows.Forms.Label
+  Friend WithEvents NumericUpDown5 As System.Windows.Forms.NumericUpDown
+  Friend WithEvents Label4 As System.Windows.Forms.Label
+  Friend WithEvents NumericUpDown6 As System.Windows.Forms.NumericUpDown
+  Friend WithEvents Label5 As System.Windows.Forms.Label
+  Friend WithEvents NumericUpDown3 As System.Windows.Forms.NumericUpDown
+  Friend WithEvents LabelPowerLoss As System.Windows.Forms.Label
+  Friend WithEvents Label7 As System.Windows.Forms.Label
+  Friend WithEvents Label6 As System.Windows.Forms.Label
+  Friend WithEvents Label8 As System.Windows.Forms.Label
+  Friend WithEvents Label9 As System.Windows.Forms.Label
+  Friend WithEvents Label10 As System.Windows.Forms.Label
+  Friend WithEvents Label11 As System.Windows.Forms.Label
+  Friend WithEvents Label12 As System.Windows.Forms.Label
+  Friend WithEvents GroupLoadProperties As System.Windows.Forms.GroupBox
+  Friend WithEvents GroupCapacitors As System.Windows.Forms.GroupBox
+  Friend WithEvents cbkVAr As System.Windows.Forms.ComboBox
+  Friend WithEvents LabelCapacitorWarning As System.Windows.Forms.Label
+  Friend WithEvents ButtonCapacitoryMaterials As System.Windows.Forms.Button
+  Friend WithEvents LabelSymbolkVAr As System.Windows.Forms.Label
+  Friend WithEvents CheckManually1 As System.Windows.Forms.CheckBox
+End Class
+End Namespace

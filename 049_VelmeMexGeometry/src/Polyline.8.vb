@@ -1,0 +1,28 @@
+Option Strict On
+
+Imports VelmeMex.DataTypes
+Imports VelmeMex.Geometry.StraightSkeleton
+Imports vdg = VectorDraw.Geometry
+Imports vdf = VectorDraw.Professional.vdFigures
+Imports vdc = VectorDraw.Professional.ComponentModel
+Imports vdo = VectorDraw.Professional.vdObjects
+Imports vlgp = VectorDraw.Professional.Constants
+
+
+Partial Public Class Polyline
+    Implements ISerializable
+
+    ''' <summary>
+    ''' Tells how the closed flag of a polyline is to be treated.
+    ''' </summary>
+    Public Enum ClosedFlagArgument As Integer
+        ''' <summary>
+        ''' Values start at 1, so a ClosedFlagArgument left at its default of zero matches none of
+        ''' the three members.
+        ''' </summary>
+        LeaveAsIs = 1
+        Closed = 2
+        Open = 3
+    End Enum
+
+End Class

@@ -1,0 +1,49 @@
+Imports VelmeMex.Projects
+Imports VelmeMex.WindowsForms
+Imports VelmeMex.WindowsForms.Toolsets
+
+Namespace Libraries.UI
+Partial Class pnlFloorHeatingSystem
+    Inherits System.Windows.Forms.UserControl
+
+#Region " IMPLEMENTS IDataChanger "
+
+    ''' <summary>
+    ''' Listeners use this event to record edits made in this panel for undo.
+    ''' </summary>
+    Public Event DataChanged As VelmeMex.Undo.IDataChanger.DataChangedEventHandler Implements VelmeMex.Undo.IDataChanger.DataChanged
+
+#End Region
+
+#Region " IMPLEMENTS IRaisesGenericEvent "
+
+#End Region
+
+#Region " IMPLEMENTS IHasToolset "
+
+    ''' <summary>
+    ''' Forwards to _Toolset without a check, so the call throws NullReferenceException while that
+    ''' field is Nothing. Unlike the events around it, this method implements no interface member.
+    ''' </summary>
+    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs)
+        _Toolset.UpdateToolState(ToolKey, e)
+    End Sub
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
+
+#End Region
+
+#Region " IMPLEMENTS IHasHelp "
+
+    Public ReadOnly Property HelpTopic As String Implements IHasHelp.HelpTopic
+        Get
+            Return _HelpTopic
+        End Get
+    End Property
+
+#End Region
+
+
+    WithEvents _Toolset As WindowsForms.Toolsets.Toolset
+
+End Class
+End Namespace

@@ -1,0 +1,75 @@
+Namespace Libraries.UI
+Partial Class pnlFloorHeatingSystem
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents pnlListFloorCovers As Panel
+    Friend WithEvents GridFloorCovers As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
+    Friend WithEvents checkDescription As CheckBox
+    Friend WithEvents checkR As CheckBox
+    Friend WithEvents splitMain As SplitContainer
+    Friend WithEvents tbcFloorSystem As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage1 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents tabGeneral As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents lblDescription As Label
+    Friend WithEvents textName As TextBox
+    Friend WithEvents picNote As PictureBox
+    Friend WithEvents textCOMMENTS As TextBox
+    Friend WithEvents tabFloorConstruction As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents grpScreed As GroupBox
+    Friend WithEvents labelUnitThermalConductivity As Label
+    Friend WithEvents labelUnitLength As Label
+    Friend WithEvents labelSymbolLE As Label
+    Friend WithEvents labelSymbolSu As Label
+    Friend WithEvents textLamda_e As NumericUpDown
+    Friend WithEvents textSu As NumericUpDown
+    Friend WithEvents grpInsulation As GroupBox
+    Friend WithEvents labelUnitThermalConductivity2 As Label
+    Friend WithEvents labelSymbolLins As Label
+    Friend WithEvents labelUnitLength2 As Label
+    Friend WithEvents labelSymbolSins As Label
+    Friend WithEvents textLamda_INS As NumericUpDown
+    Friend WithEvents textSins As NumericUpDown
+    Friend WithEvents grpPipe As GroupBox
+    Friend WithEvents grpFloorCover As GroupBox
+    Friend WithEvents labelUnitThermalResistance As Label
+    Friend WithEvents textRb As NumericUpDown
+    Friend WithEvents labelSymbolRLB As Label
+    Friend WithEvents btnSelectCover As Button
+    Friend WithEvents textFLOOR_COVER_NAME As TextBox
+    Friend WithEvents grpConductingDevice As GroupBox
+    Friend WithEvents labelUnitThermalConductivity3 As Label
+    Friend WithEvents labelUnitLength3 As Label
+    Friend WithEvents labelSymbolLwl As Label
+    Friend WithEvents textLamda_WL As NumericUpDown
+    Friend WithEvents labelSymbolSw As Label
+    Friend WithEvents textS_WL As NumericUpDown
+    Friend WithEvents picCrossSection As PictureBox
+    Friend WithEvents tabHeatFlow As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents tbcLower As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage2 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents tabHeatFlowTable As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents GridHeatFlows As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents tabChart As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents vd As VectorDraw.Professional.Control.VectorDrawBaseControl
+    Friend WithEvents btnSelectPipe As Button
+    Friend WithEvents labelTubeModel As Label
+    Friend WithEvents groupCoolingSystem As GroupBox
+    Friend WithEvents groupDesignTemperatures2 As GroupBox
+    Friend WithEvents NumericUpDown1 As NumericUpDown
+    Friend WithEvents labelUnitTemperature8 As Label
+    Friend WithEvents labelUnitTemperature7 As Label
+    Friend WithEvents labelSymbolThitaC3 As Label
+    Friend WithEvents labelSymbolThitaC2 As Label
+    Friend WithEvents lblReturn2 As Label
+    Friend WithEvents NumericUpDown2 As NumericUpDown
+    Friend WithEvents lblSupply2 As Label
+    Friend WithEvents labelUnitTemperature6 As Label
+    Friend WithEvents labelSymbolThitaIC As Label
+    Friend WithEvents NumericUpDown3 As NumericUpDown
+    Friend WithEvents lblRoomTemperature2 As Label
+    Friend WithEvents groupHeatingSystem As GroupBox
+    Friend WithEvents grpHeatedFloorSolution As GroupBox
+    Friend WithEvents labelTHITA_Fm As Label
+End Class
+End Namespace

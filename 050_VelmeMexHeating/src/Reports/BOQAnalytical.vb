@@ -1,0 +1,123 @@
+Option Strict On
+Option Explicit On
+Option Infer Off
+
+Imports VelmeMex.Localization
+Imports VelmeMex.Applications
+Imports VelmeMex.Documents
+Imports VelmeMex.Models
+Imports VelmeMex.Libraries
+Imports VelmeMex.Piping
+Imports VelmeMex.Products
+Imports VelmeMex.QuantityEstimation
+Imports VelmeMex.Reports
+Imports VelmeMex.TSystem.ComponentModel
+
+Namespace Reports
+
+	Public Class BOQAnalytical
+		Inherits Section
+		Implements IDeferredProduction
+
+		Private _strings As LocalizedStrings
+		Private _doc As Document
+		Private _RS As Settings
+		Private _project As HeatingProject
+
+		Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
+
+		Public Sub New(ByVal document As Document, ByVal Project As HeatingProject)
+			_doc = document
+			' The strings file name is built from the class name and the current language, so
+			' renaming the class changes which file is loaded.
+			_strings = New LocalizedStrings("Heating\rpt" & TypeName(Me) & "_" & Application.Current.Language)
+			Me.Title = _strings.LocalizedString("%%Title%%")
+			ForceEvenPageCount = True
+			_project = Project
+			_RS = Project.ReportSettings
+		End Sub
+
+
+		Public Sub FillContent() Implements IDeferredProduction.FillContent
+			' Clearing first lets FillContent run again without duplicating content.
+			Me.Content.Clear()
+			InitializeHeaderFooter()
+
+			Me.Content.Add(Template.ReportSectionTitle(_doc, Me.PageNetWidth, Me.Title, _strings.LocalizedString("Project"), _RS.Office & " " & _project.Name))
+
+			Me.Content.Add(New Bookmark(_project.Name & " , " & Me.Title, _doc.GetStyle(Style.StyleType.Heading3)))
+
+			Me.Content.Add(GetHeaderTable())
+			Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))
+
+			Me.Content.Add(GetBodyTable())
+		End Sub
+
+		Private Function GetBodyTable() As Table
+
+			' Seven widths, one per header label and per cell added for each item; they sum to
+			' 100.
+			Dim t As New Table(Me.PageNetWidth, New Single() { 3, 	13, 35,		17,				12,					10,				10	})
+			With t
+				.Cell_ActiveStyle = _doc.GetStyle("ExtraSmall")
+				.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
+				.Cell_ActiveBackColor = Document.ReportTableHeaderColor
+				.AddCells(New String() {
+											_strings.LocalizedString("%%No%%"),
+											_strings.LocalizedString("Name"),
+											_strings.LocalizedString("Description"),
+											_strings.LocalizedString("Model"),
+											_strings.LocalizedString("QuantityWithUnit"),
+											_strings.LocalizedString("Brandname"),
+											_strings.LocalizedString("Code")
+									  })
+				.Cell_ActiveStyle = _doc.GetStyle("ExtraSmall")
+				' Dropping the back color keeps the header color off item rows; cells without
+				' their own alignment stay centered.
+				.Cell_ActiveBackColor = Nothing
+
+				Dim LOM As ExtendedList(Of VelmeMex.QuantityEstimation.Item) = _project.GetMaterialSurveyor.GetLOM
+				For Each lomItem As VelmeMex.QuantityEstimation.Item In LOM
+					' Rows are numbered from 1 by list position; an empty list leaves only the
+					' header row.
+					.AddCell(((LOM.IndexOf(lomItem) + 1)).ToString)
+					.AddCell(lomItem.Name, HorizontalAlignment:=Style.HorizontalAlignments.Left)
+					.AddCell(lomItem.Description, HorizontalAlignment:=Style.HorizontalAlignments.Left)
+					.AddCell(lomItem.Model)
+					.AddCell(lomItem.QuantityWithUnit)
+					' KeyReference must be a Model with a Table, or the cast or the Table access
+					' throws.
+					.AddCell(CType(lomItem.KeyReference, Model).Table.ManufacturerName, HorizontalAlignment:=Style.HorizontalAlignments.Center, VerticalAlignment:=Style.VerticalAlignments.Middle)
+					.AddCell(lomItem.Code)
+				Next
+			End With
+
+			Return t
+		End Function
+
+		Private Function GetHeaderTable() As Table
+			Dim labels() As String =
+			{
+				SimpleLocalization.L("Project Code-Name", "Κωδικός-Όνομα Έργου"),
+				SimpleLocalization.L("Project Address", "Διεύθυνση Έργου"),
+				SimpleLocalization.L("Project Owner", "Ιδιοκτήτης Έργου")
+			}
+			' Values pair with labels by index, so both arrays keep the same order and length.
+			Dim values() As String =
+			{
+				_project.FullName,
+				_project.FullAddress,
+				_project.Customer.FullName
+			}
+			Return GetHeaderTableForProjectReport(_doc, labels, values)
+		End Function
+
+		Public Sub InitializeHeaderFooter()
+			Dim pageText As String = SimpleLocalization.L("Page", "Σελίδα")
+			Dim fromText As String = SimpleLocalization.L("from", "από")
+			InitializeHeaderFooterForProjectReport(_doc, New Image(_RS.LogoForHeader), _RS.Footer, _RS.DateToString, _project.FullName, pageText, fromText)
+		End Sub
+
+
+	End Class
+End Namespace

@@ -1,0 +1,340 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+
+Imports VelmeMex.Architectural.Tests
+Imports VelmeMex.Heating.Tests
+Imports VelmeMex.Tests
+Imports VelmeMex.DataTypes.Collections
+Imports VelmeMex.Heating.Constants
+Imports VelmeMex.Heating.Cooling
+Imports VelmeMex.Heating.Tests.Abbreviations
+Imports VelmeMex.Tests.Abbreviations
+
+''' <summary>
+''' UI tests for the cooling-load tab. Each test draws a room, opens the tab, selects a tree
+''' node and checks that node's grid or the room's row counts.
+''' </summary>
+<TestClass>
+Public Class CoolingLoadPanel
+
+    <ClassInitialize()>
+    Public Shared Sub Init(testContext As TestContext)
+        ' Runs once before any test in this class. Per-test state is reset separately in
+        ' TestInitialize.
+        TestBed.Initialize(testContext, True)
+    End Sub
+
+    <TestInitialize>
+    Public Sub TestInitialize()
+        ' Fully qualified on purpose: inside this class an unqualified TestInitialize() would
+        ' bind to this method itself and recurse without end.
+        VelmeMex.Heating.Tests.Abbreviations.TestInitialize()
+    End Sub
+
+    <TestMethod>
+    Public Sub ClickAllCoolingLoadTreeNodes()
+        ClickRoomTool()
+        ' The room tool with two corner points draws a 10 x 10 room with no walls. Every
+        ' per-area value in the tests below scales from this 100 m² floor.
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        ' No assertion here. The test passes as long as selecting every node, nested ones
+        ' included, throws nothing.
+        For Each node In GetTreeNodesFlattened("CoolingLoadTree")
+            SelectTreeNode("CoolingLoadTree", node.Name)
+        Next
+    End Sub
+
+    <TestMethod>
+    Public Sub ClickRoomExternalLoadsNode()
+        ' Walls are drawn first as a closed box, then the room tool is clicked inside them at
+        ' (5, 5). The room then picks up the four walls as exterior surfaces. Drawing the room
+        ' directly, as the other tests do, leaves no walls to list.
+        ClickWallTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickRoomTool()
+        Click(5, 5)
+        ClickCoolingLoadRibbonTab()
+        ' Single() throws if no node, or more than one node, ends with this suffix. The part
+        ' of the node name before "#N_" is not relied on.
+        Dim externalLoadsNode = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_ExternalLoads"))
+        SelectTreeNode("CoolingLoadTree", externalLoadsNode.Name)
+        Dim res = GetGridTextualRepresentation("GridSurfaces")
+        ' Four exterior walls of 28,20 m² each. With a 10 m side this corresponds to a wall
+        ' height of 2,82 m. Rows run N, E, S, W, so WALL_2 comes first and the grid order is
+        ' not the wall numbering.
+        Const external_loads_surfaces As String = "
+┌────┬────────┬──┬───────────────┬──────────┬───────────────────────────────────────────────────────────┬────────────────┬─────────────┬────────────┬──────────────────────────┬──────────────┬────────────────┬───────────────┬───┐
+│ Nr │ Name   │  │ Surface type  │ Added by │ Construction type                                         │ Area (Ak) [m²] │ Orientation │ Wall color │ Shading coefficient (SC) │ Glazing type │ Shading device │ Local shading │ i │
+╞════╪════════╪══╪═══════════════╪══════════╪═══════════════════════════════════════════════════════════╪════════════════╪═════════════╪════════════╪══════════════════════════╪══════════════╪════════════════╪═══════════════╪═══╡
+│ 1  │ WALL_2 │  │ Exterior wall │ Model    │ T1 - Brick wall with 8 cm external insulation (U = 0,380) │          28,20 │ N           │ Light      │                     1,00 │              │                │ -             │   │
+├────┼────────┼──┼───────────────┼──────────┼───────────────────────────────────────────────────────────┼────────────────┼─────────────┼────────────┼──────────────────────────┼──────────────┼────────────────┼───────────────┼───┤
+│ 2  │ WALL_3 │  │ Exterior wall │ Model    │ T1 - Brick wall with 8 cm external insulation (U = 0,380) │          28,20 │ E           │ Light      │                     1,00 │              │                │ -             │   │
+├────┼────────┼──┼───────────────┼──────────┼───────────────────────────────────────────────────────────┼────────────────┼─────────────┼────────────┼──────────────────────────┼──────────────┼────────────────┼───────────────┼───┤
+│ 3  │ WALL_4 │  │ Exterior wall │ Model    │ T1 - Brick wall with 8 cm external insulation (U = 0,380) │          28,20 │ S           │ Light      │                     1,00 │              │                │ -             │   │
+├────┼────────┼──┼───────────────┼──────────┼───────────────────────────────────────────────────────────┼────────────────┼─────────────┼────────────┼──────────────────────────┼──────────────┼────────────────┼───────────────┼───┤
+│ 4  │ WALL_1 │  │ Exterior wall │ Model    │ T1 - Brick wall with 8 cm external insulation (U = 0,380) │          28,20 │ W           │ Light      │                     1,00 │              │                │ -             │   │
+└────┴────────┴──┴───────────────┴──────────┴───────────────────────────────────────────────────────────┴────────────────┴─────────────┴────────────┴──────────────────────────┴──────────────┴────────────────┴───────────────┴───┘
+"
+
+        Const external_loads_surfaces_el As String = "
+┌────┬──────────┬──┬───────────────────┬────────────────┬──────────────────────────────────────────────────────────────────┬──────────────────┬─────────────────────┬─────────┬─────────────────────────────────────┬────────────────────────────┬────────────────────────────┬────────────────┬───┐
+│ Nr │ Όνομα    │  │ Τύπος επιφάνειας  │ Προστέθηκε από │ Δομικό στοιχείο                                                  │ Εμβαδό (Ak) [m²] │ Προσα- νατο- λισμός │ Χρώμα   │ Συντελεστής εξωτερικής σκίασης (SC) │ Τύπος και πάχος υαλοπίνακα │ Διάταξη εσωτερικής σκίασης │ Εξωτ. σκίαστρο │ i │
+╞════╪══════════╪══╪═══════════════════╪════════════════╪══════════════════════════════════════════════════════════════════╪══════════════════╪═════════════════════╪═════════╪═════════════════════════════════════╪════════════════════════════╪════════════════════════════╪════════════════╪═══╡
+│ 1  │ Τοίχος_2 │  │ Εξωτερικός τοίχος │ Μοντέλο        │ T1 - Διπλός δρομικός τοίχος με εξωτερική μόνωση 8 cm (U = 0,380) │            28,20 │ B                   │ Ανοιχτό │                                1,00 │                            │                            │ -              │   │
+├────┼──────────┼──┼───────────────────┼────────────────┼──────────────────────────────────────────────────────────────────┼──────────────────┼─────────────────────┼─────────┼─────────────────────────────────────┼────────────────────────────┼────────────────────────────┼────────────────┼───┤
+│ 2  │ Τοίχος_3 │  │ Εξωτερικός τοίχος │ Μοντέλο        │ T1 - Διπλός δρομικός τοίχος με εξωτερική μόνωση 8 cm (U = 0,380) │            28,20 │ Α                   │ Ανοιχτό │                                1,00 │                            │                            │ -              │   │
+├────┼──────────┼──┼───────────────────┼────────────────┼──────────────────────────────────────────────────────────────────┼──────────────────┼─────────────────────┼─────────┼─────────────────────────────────────┼────────────────────────────┼────────────────────────────┼────────────────┼───┤
+│ 3  │ Τοίχος_4 │  │ Εξωτερικός τοίχος │ Μοντέλο        │ T1 - Διπλός δρομικός τοίχος με εξωτερική μόνωση 8 cm (U = 0,380) │            28,20 │ Ν                   │ Ανοιχτό │                                1,00 │                            │                            │ -              │   │
+├────┼──────────┼──┼───────────────────┼────────────────┼──────────────────────────────────────────────────────────────────┼──────────────────┼─────────────────────┼─────────┼─────────────────────────────────────┼────────────────────────────┼────────────────────────────┼────────────────┼───┤
+│ 4  │ Τοίχος_1 │  │ Εξωτερικός τοίχος │ Μοντέλο        │ T1 - Διπλός δρομικός τοίχος με εξωτερική μόνωση 8 cm (U = 0,380) │            28,20 │ Δ                   │ Ανοιχτό │                                1,00 │                            │                            │ -              │   │
+└────┴──────────┴──┴───────────────────┴────────────────┴──────────────────────────────────────────────────────────────────┴──────────────────┴─────────────────────┴─────────┴─────────────────────────────────────┴────────────────────────────┴────────────────────────────┴────────────────┴───┘
+"
+
+        ' L picks the English or the Greek expected table. Both tables use a decimal comma, so
+        ' the comparison depends on the grid's number format as well as on the language. Trim
+        ' drops the line breaks that open and close the constants.
+        Assert.AreEqual(SimpleLocalization.L(external_loads_surfaces, external_loads_surfaces_el).Trim, res.Trim)
+    End Sub
+
+    <TestMethod>
+    Public Sub ClickRoomPeopleNode_AssertDefaultValues()
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        Dim peopleNode = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_People"))
+        SelectTreeNode("CoolingLoadTree", peopleNode.Name)
+        Dim res = GetGridTextualRepresentation("GridRoomPeople")
+        ' The floor from the 10 x 10 box is 100 m², so 5,00 m² per person gives 100 / 5 = 20
+        ' people.
+        Const room_people_no_row As String = "
+┌───────────────────────────────┬───────────────────────────────────┬──────────────────────────────────────────────┐
+│           Activity            │         Number of people          │                   Various                    │
+├────┬────────────────┬────┬────┼──────────┬───────────────┬────────┼───────────────────────┬──────────────────────┤
+│ Nr │ Activity       │    │    │ Quantity │ Measure Unit  │ People │ Radiant percent  [%]  │ Schedule             │
+╞════╪════════════════╪════╪════╪══════════╪═══════════════╪════════╪═══════════════════════╪══════════════════════╡
+│ 1  │ Sedentary work │ 80 │ 80 │     5,00 │ m2_per_person │ 20     │                  50,0 │ People time schedule │
+└────┴────────────────┴────┴────┴──────────┴───────────────┴────────┴───────────────────────┴──────────────────────┘
+"
+
+        Const room_people_no_row_el As String = "
+┌───────────────────────────────────────────────────────────────────────────────────────┬───────────────────────────────────────────────┬──────────────────────────────────────────────────────────┐
+│                                     Δραστηριότητα                                     │                Αριθμός ατόμων                 │                         Διάφορα                          │
+├────┬───────────────────┬──────────────────────────────┬───────────────────────────────┼──────────┬─────────────────┬──────────────────┼────────────────────────────────┬─────────────────────────┤
+│ Nr │ Δραστηριότητα     │ Αισθητό φορτίο ανά άτομο [W] │ Λανθάνον φορτίο ανά άτομο [W] │ Ποσότητα │ Μονάδα μέτρησης │ Αριθμός Ανθρώπων │ Ποσοστό που ακτινοβολεί.  [%]  │ Χρονοπρόγραμμα          │
+╞════╪═══════════════════╪══════════════════════════════╪═══════════════════════════════╪══════════╪═════════════════╪══════════════════╪════════════════════════════════╪═════════════════════════╡
+│ 1  │ Καθιστική εργασία │ 80                           │ 80                            │     5,00 │ m2_per_person   │ 20               │                           50,0 │ Χρονοπρόγραμμα ανθρώπων │
+└────┴───────────────────┴──────────────────────────────┴───────────────────────────────┴──────────┴─────────────────┴──────────────────┴────────────────────────────────┴─────────────────────────┘
+"
+
+        ' Same English/Greek selection and trimming as in the external-loads test.
+        Assert.AreEqual(SimpleLocalization.L(room_people_no_row, room_people_no_row_el).Trim, res.Trim)
+    End Sub
+
+
+    <TestMethod>
+    Public Sub ClickRoomLightingNode()
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        Dim lightingNode = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_Lighting"))
+        SelectTreeNode("CoolingLoadTree", lightingNode.Name)
+        Dim res = GetGridTextualRepresentation("GridRoomLighting")
+        ' At 2,00 W per m², the 100 m² floor gives 2 × 100 = 200 W.
+        Const room_lighting_1_row As String = "
+┌────────────────────────────────────────────────────────────────────────────┬───────────────────────────────────────────────────────────────┐
+│                               Lighting Watt                                │                            Various                            │
+├────┬────────────────┬──────────┬──────────────┬────────────────────────────┼───────────────────────┬────────────────┬──────────────────────┤
+│ Nr │ Luminaire name │ Quantity │ Measure Unit │ Electrical Power (P)  [W]  │ Radiant percent  [%]  │ Ballast factor │ Schedule             │
+╞════╪════════════════╪══════════╪══════════════╪════════════════════════════╪═══════════════════════╪════════════════╪══════════════════════╡
+│ 1  │ LED luminaire  │     2,00 │ Watt_per_m2  │ 200                        │                 100,0 │           0,00 │ Lights time schedule │
+└────┴────────────────┴──────────┴──────────────┴────────────────────────────┴───────────────────────┴────────────────┴──────────────────────┘
+"
+
+
+        Const room_lighting_1_row_el As String = "
+┌────────────────────────────────────────────────────────────────────────────────┬────────────────────────────────────────────────────────────────────────────────┐
+│                                 Watt φωτισμού                                  │                                    Διάφορα                                     │
+├────┬──────────────────┬──────────┬─────────────────┬───────────────────────────┼───────────────────────────────┬──────────────────────┬─────────────────────────┤
+│ Nr │ Όνομα φωτιστικού │ Ποσότητα │ Μονάδα μέτρησης │ Ηλεκτρική Ισχύς (P)  [W]  │ Ποσοστό που ακτινοβολεί  [%]  │ Συντελεστής μπάλλαστ │ Χρονοπρόγραμμα          │
+╞════╪══════════════════╪══════════╪═════════════════╪═══════════════════════════╪═══════════════════════════════╪══════════════════════╪═════════════════════════╡
+│ 1  │ LED luminaire    │     2,00 │ Watt_per_m2     │ 200                       │                         100,0 │                 0,00 │ Χρονοπρόγραμμα φωτισμού │
+└────┴──────────────────┴──────────┴─────────────────┴───────────────────────────┴───────────────────────────────┴──────────────────────┴─────────────────────────┘
+"
+
+        Assert.AreEqual(SimpleLocalization.L(room_lighting_1_row, room_lighting_1_row_el).Trim, res.Trim)
+    End Sub
+
+    <TestMethod>
+    Public Sub ClickRoomMiscellaneousNode()
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        Dim miscellaneousNode = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_Miscellaneous"))
+        SelectTreeNode("CoolingLoadTree", miscellaneousNode.Name)
+        Dim res = GetGridTextualRepresentation("GridRoomMiscellaneous")
+        ' The sensible load is 2,00 W/m² × 100 m² = 200 W. The latent load is 0,00 W/m², which
+        ' gives 0 W.
+        Const room_miscellaneous_1_row As String = "
+┌──────────────────────────────────────────────────────────────────────────────────────────────────────┬─────────────────────────────────────────────────────┬─────────────────────────────┐
+│                                     Miscellaneous sensible load                                      │              Miscellaneous latent load              │           Various           │
+├────┬────────────────┬───────────────┬──────────────┬─────────────────────────┬───────────────────────┼─────────────┬──────────────┬────────────────────────┼─────────────────────────────┤
+│ Nr │ Equipment name │ Sensible load │ Measure Unit │ Sensible load (P)  [W]  │ Radiant percent  [%]  │ Latent load │ Measure Unit │ Latent  load (P)  [W]  │ Schedule                    │
+╞════╪════════════════╪═══════════════╪══════════════╪═════════════════════════╪═══════════════════════╪═════════════╪══════════════╪════════════════════════╪═════════════════════════════╡
+│ 1  │ name           │          2,00 │ Watt_per_m2  │ 200                     │                 100,0 │        0,00 │ Watt_per_m2  │ 0                      │ Miscellaneous time schedule │
+└────┴────────────────┴───────────────┴──────────────┴─────────────────────────┴───────────────────────┴─────────────┴──────────────┴────────────────────────┴─────────────────────────────┘
+"
+
+        Const room_miscellaneous_1_row_el As String = "
+┌───────────────────────────────────────────────────────────────────────────────────────────────────────────────────────────────┬───────────────────────────────────────────────────────────────────────────┬─────────────────────────┐
+│                                                    Αισθητό φορτίο συσκευών                                                    │                         Λανθάνον φορτίο συσκευών                          │         Διάφορα         │
+├────┬────────────────┬──────────────────┬─────────────────────────┬───────────────────────────┬────────────────────────────────┼───────────────────┬──────────────────────────┬────────────────────────────┼─────────────────────────┤
+│ Nr │ Όνομα Συσκευής │ Αισθητό Ποσότητα │ Αισθητό μονάδα μέτρησης │ Αισθητό  φορτίο (P)  [W]  │ Ποσοστό που ακτινοβολεί.  [%]  │ Λανθάνον Ποσότητα │ Λανθάνον μονάδα μέτρησης │ Λανθάνον  φορτίο (P)  [W]  │ Χρονοπρόγραμμα          │
+╞════╪════════════════╪══════════════════╪═════════════════════════╪═══════════════════════════╪════════════════════════════════╪═══════════════════╪══════════════════════════╪════════════════════════════╪═════════════════════════╡
+│ 1  │ name           │             2,00 │ Watt_per_m2             │ 200                       │                          100,0 │              0,00 │ Watt_per_m2              │ 0                          │ Χρονοπρόγραμμα συσκευών │
+└────┴────────────────┴──────────────────┴─────────────────────────┴───────────────────────────┴────────────────────────────────┴───────────────────┴──────────────────────────┴────────────────────────────┴─────────────────────────┘
+"
+
+        Assert.AreEqual(SimpleLocalization.L(room_miscellaneous_1_row, room_miscellaneous_1_row_el).Trim, res.Trim)
+    End Sub
+
+    <TestMethod>
+    Public Sub ClickRoomVentilationNode()
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        Dim ventilationNode = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_Ventilation"))
+        SelectTreeNode("CoolingLoadTree", ventilationNode.Name)
+        Dim res = GetGridTextualRepresentation("GridRoomVentilation")
+        ' Quantity is already in m³/h, so the supply column repeats it unchanged (33,60).
+        Const ventilation_1_row As String = "
+┌──────────────────────────────────────────────────────────────┬──────────┐
+│                           Air flow                           │ Various  │
+├────┬──────────┬──────────────┬───────────────────────────────┼──────────┤
+│ Nr │ Quantity │ Measure Unit │ Fresh air supply (Q)  [m³/h]  │ Schedule │
+╞════╪══════════╪══════════════╪═══════════════════════════════╪══════════╡
+│ 1  │    33,60 │ m3_per_h     │                         33,60 │ -        │
+└────┴──────────┴──────────────┴───────────────────────────────┴──────────┘
+"
+
+        Const ventilation_1_row_el As String = "
+┌──────────────────────────────────────────────────────────────────┬────────────────┐
+│                           Παροχή αέρα                            │    Διάφορα     │
+├────┬──────────┬─────────────────┬────────────────────────────────┼────────────────┤
+│ Nr │ Ποσότητα │ Μονάδα μέτρησης │ Παροχή νωπού αέρα (Q)  [m³/h]  │ Χρονοπρόγραμμα │
+╞════╪══════════╪═════════════════╪════════════════════════════════╪════════════════╡
+│ 1  │    33,60 │ m3_per_h        │                          33,60 │ -              │
+└────┴──────────┴─────────────────┴────────────────────────────────┴────────────────┘
+"
+
+        Assert.AreEqual(SimpleLocalization.L(ventilation_1_row, ventilation_1_row_el).Trim, res.Trim)
+    End Sub
+
+    <TestMethod>
+    Public Sub ClickRoomInifiltrationNode()
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        Dim infiltrationNode = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_Infiltration"))
+        SelectTreeNode("CoolingLoadTree", infiltrationNode.Name)
+        Dim res = GetGridTextualRepresentation("GridRoomInfiltration")
+        ' The expected table is identical to the ventilation one, including the "Fresh air
+        ' supply" header. A change to either panel's layout shows up as a difference between
+        ' these two tests.
+        Const room_infiltration_1_flow As String = "
+┌──────────────────────────────────────────────────────────────┬──────────┐
+│                           Air flow                           │ Various  │
+├────┬──────────┬──────────────┬───────────────────────────────┼──────────┤
+│ Nr │ Quantity │ Measure Unit │ Fresh air supply (Q)  [m³/h]  │ Schedule │
+╞════╪══════════╪══════════════╪═══════════════════════════════╪══════════╡
+│ 1  │    33,60 │ m3_per_h     │                         33,60 │ -        │
+└────┴──────────┴──────────────┴───────────────────────────────┴──────────┘
+"
+
+        Const room_infiltration_1_flow_el As String = "
+┌──────────────────────────────────────────────────────────────────┬────────────────┐
+│                           Παροχή αέρα                            │    Διάφορα     │
+├────┬──────────┬─────────────────┬────────────────────────────────┼────────────────┤
+│ Nr │ Ποσότητα │ Μονάδα μέτρησης │ Παροχή νωπού αέρα (Q)  [m³/h]  │ Χρονοπρόγραμμα │
+╞════╪══════════╪═════════════════╪════════════════════════════════╪════════════════╡
+│ 1  │    33,60 │ m3_per_h        │                          33,60 │ -              │
+└────┴──────────┴─────────────────┴────────────────────────────────┴────────────────┘
+"
+
+        Assert.AreEqual(SimpleLocalization.L(room_infiltration_1_flow, room_infiltration_1_flow_el).Trim, res.Trim)
+    End Sub
+
+    <TestMethod>
+    Public Sub AddNewRow()
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        ' The node list is read once and reused for every panel. Lookup is by name suffix, and
+        ' SelectTreeNode takes the name, so the test depends on node names staying stable
+        ' rather than on node objects.
+        With GetTreeNodesFlattened("CoolingLoadTree")
+            For Each row In subPanels
+                Dim coolingLoadTreeNode = .Single(Function(n) n.Name.EndsWith("#N_" & row.Key))
+                SelectTreeNode("CoolingLoadTree", coolingLoadTreeNode.Name)
+
+                ' Same one-room rule as in RemoveRow. The count comes from the room model, not
+                ' the grid, so the test proves AddRow changed the room's collection.
+                Dim rowCount = row.Value(prjh.Rooms().Single)
+#Disable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
+                ClickRibbonButton("AddRow")
+#Enable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
+                ' Exactly one row per click. The next panel is checked against its own freshly
+                ' read count, so rows added earlier in the loop do not interfere.
+                Assert.AreEqual(rowCount + 1, row.Value(prjh.Rooms().Single))
+            Next
+        End With
+    End Sub
+
+    <TestMethod>
+    Public Sub RemoveRow()
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        With GetTreeNodesFlattened("CoolingLoadTree")
+            For Each row In subPanels
+                Dim coolingLoadTreeNode = .Single(Function(n) n.Name.EndsWith("#N_" & row.Key))
+                SelectTreeNode("CoolingLoadTree", coolingLoadTreeNode.Name)
+                ' Checked right after the node is selected and before any grid row is
+                ' selected. SubtractRow must start disabled on every panel, including panels
+                ' with no rows.
+                Assert.IsFalse(GetToolEnabledState("SubtractRow"))
+                ' Single() throws unless the project holds exactly one room. The one box drawn
+                ' above guarantees that. The count is taken before the click, so the assertion
+                ' compares against the model state just before removal.
+                Dim rowCount = row.Value(prjh.Rooms().Single)
+                ' A panel with no rows has nothing to select, so only the disabled-state check
+                ' above applies to it.
+                If rowCount > 0 Then
+                    ' The predicate selects every row in the grid. The expected count below
+                    ' drops by exactly one, which matches the single default row each panel
+                    ' shows in the expected tables.
+                    SelectGridRows("GridRoom" & row.Key, Function(r) True)
+                    Assert.IsTrue(GetToolEnabledState("SubtractRow"))
+#Disable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
+                    ClickRibbonButton("SubtractRow")
+#Enable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
+                    Assert.AreEqual(rowCount - 1, row.Value(prjh.Rooms().Single))
+                End If
+            Next
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Each key does three jobs. It is the suffix of the tree node name after "#N_", the suffix
+    ''' of the grid name after "GridRoom", and the label of the panel. The value counts that
+    ''' panel's rows in the room model. "Lighting" reads the Lights collection, so the key and
+    ''' the property name differ. Both AddNewRow and RemoveRow iterate this map, so a new panel
+    ''' needs a matching node, grid and collection.
+    ''' </summary>
+    Private subPanels As New Dictionary(Of String, Func(Of Room, Integer)) From {
+       {"People", Function(r) r.People.Count},
+       {"Lighting", Function(r) r.Lights.Count},
+       {"Miscellaneous", Function(r) r.Miscellaneous.Count},
+       {"Infiltration", Function(r) r.Infiltration.Count},
+       {"Ventilation", Function(r) r.Ventilation.Count}
+   }
+End Class

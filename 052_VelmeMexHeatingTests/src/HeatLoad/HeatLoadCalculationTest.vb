@@ -1,0 +1,331 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Architectural.Extensions
+Imports VelmeMex.Heating.Elements
+Imports VelmeMex.Tests
+
+Namespace HeatLoad
+
+<TestClass()>
+Public Class SimpleScenarios
+
+    <ClassInitialize()>
+    Public Shared Sub Initialize(tc As TestContext)
+        TestBed.Initialize(tc, True)
+    End Sub
+
+    <TestInitialize()>
+    Public Sub TestInitialize()
+
+        Call Abbreviations.TestInitialize()
+
+        ' Each test here starts on the building model tab and switches to the heat load tab only
+        ' after drawing.
+        Call Architectural.Tests.Abbreviations.ClickBuildingModelRibbonTab()
+
+    End Sub
+
+    <TestMethod()> Public Sub NoSurfaces_NaturalVentilation()
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+
+        prjh.Rooms.Single().VentilationSystem = Room.SystemsOfVentilation.Natural
+
+        ' The load is read only after surfaces are rediscovered on the heat load tab, so it
+        ' reflects what that step found. With no walls, the expected 4717 covers natural
+        ' ventilation alone.
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Call Abbreviations.ClickRediscoverSurfacesTool()
+
+        Dim heatLoad As Double = prjh.Rooms.Single.HeatLoad
+
+        Call Util.AssertDoublesAreEqual(4717, heatLoad)
+
+    End Sub
+
+    <TestMethod()> Public Sub NoSurfaces_MechanicalVentilation()
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+        prjh.Rooms.Single().VentilationSystem = Room.SystemsOfVentilation.Mechanical
+        ' These two mechanical ventilation inputs change the expected load from 4717 to 4739.
+        prjh.Rooms.Single().Vsu_i = 2
+        prjh.Rooms.Single().Vmech_inf_i = 3
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Call Abbreviations.ClickRediscoverSurfacesTool()
+
+        Dim heatLoad As Double = prjh.Rooms.Single.HeatLoad
+
+        Call prjh.Rooms.Single.CalculateHeatLoad()
+
+        Call Util.AssertDoublesAreEqual(4739, heatLoad)
+
+    End Sub
+
+    <TestMethod()> Public Sub OneWall()
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.Click({0, 0},
+                                                      {10, 0})
+        Call Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Call Abbreviations.ClickRediscoverSurfacesTool()
+
+        ' The calculation sheet opens only under a debugger, so unattended runs show no window.
+        If Debugger.IsAttached Then
+            Call prjh.ViewHeatLoadCalculationSheet()
+        End If
+
+        Dim heatLoad As Double = prjh.Rooms.Single.HeatLoad
+
+        Call Util.AssertDoublesAreEqual(4934, heatLoad)
+
+    End Sub
+
+    <TestMethod()> Public Sub FourWalls()
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+        Call Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        ' A single click inside the closed walls places the room, instead of giving box corners.
+        Call Architectural.Tests.Abbreviations.Click(2.5, 2.5)
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Call Abbreviations.ClickRediscoverSurfacesTool()
+
+        Dim r As Room = prjh.Rooms.Single()
+
+        If Debugger.IsAttached Then
+            Call prjh.ViewHeatLoadCalculationSheet()
+        End If
+
+        Call Util.AssertDoublesAreEqual(4983, r.HeatLoad)
+
+    End Sub
+
+    <TestMethod()> Public Sub TwoHeatedRooms()
+
+        ' Ground slab under the whole 5×5 footprint.
+        Call Architectural.Tests.Abbreviations.ClickSlabTool_Ground30cm()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 5, 5)
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 5, 5)
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call VelmeMex.Tests.Abbreviations.ClickRibbonButton("WallModeMiddle")
+        Call Architectural.Tests.Abbreviations.Click({2.5, 0}, {2.5, 5})
+        Call Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        ' One click in each half creates the two rooms.
+        Call Architectural.Tests.Abbreviations.Click(1, 1)
+        Call Architectural.Tests.Abbreviations.Click(4, 1)
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Call Abbreviations.ClickRediscoverSurfacesTool()
+
+        If Debugger.IsAttached Then
+            Call prjh.ViewHeatLoadCalculationSheet()
+        End If
+
+        ' Every room must match 592 within 0.00001.
+        Assert.IsTrue(prjh.Rooms.All(Function(r As Room) TSystem.Double.AreEqual(592, r.HeatLoad, 0.00001)))
+
+    End Sub
+
+End Class
+
+<TestClass()>
+Public Class SurfaceOrientations
+
+    <ClassInitializeAttribute()>
+    Public Shared Sub Init(testContext As TestContext)
+        TestBed.Initialize(testContext, True)
+    End Sub
+
+    <TestInitialize()>
+    Public Sub TestInitialize()
+        Call Abbreviations.TestInitialize()
+    End Sub
+
+    <TestMethod()> Public Sub SurfaceOrientations_ShouldIncludeBuildingNorthAngle()
+
+        Dim originalNorthAngle As Double = Architectural.Tests.Abbreviations.bld.NorthAngleDegrees
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.Click(5, 5)
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+
+        Const stepsCount = 16
+
+        For i As Integer = 0 To stepsCount - 1
+
+            Dim surfaceOrientations As List(Of Geometry.Coordinates.Orientations) =
+                Architectural.Tests.Abbreviations.bld.Rooms.
+                    SelectMany(Function(r As Architectural.Elements.Room) r.Surfaces).
+                    Select(Function(s As Architectural.Elements.Surface) s.Orientation).
+                    ToList()
+
+            Dim expectedOrientations As IEnumerable(Of Geometry.Coordinates.Orientations) = GetExpectedOrientations(i)
+
+            ' Compares by position, so the surfaces must come back in the same order as the
+            ' expected list, not merely as the same set.
+            Assert.IsTrue(AreEqual(expectedOrientations, surfaceOrientations))
+
+            ' 360 / 16 = 22.5° per step, so the 16 steps make one full turn.
+            Architectural.Tests.Abbreviations.bld.NorthAngleDegrees += 360 / stepsCount
+
+        Next
+
+        ' Puts the building's north angle back so later tests do not start rotated.
+        Architectural.Tests.Abbreviations.bld.NorthAngleDegrees = originalNorthAngle
+
+    End Sub
+
+    Private Function GetExpectedOrientations(i As Integer) As IEnumerable(Of Geometry.Coordinates.Orientations)
+
+        ' Step i expects the first surface to have the orientation whose enum value is i. This
+        ' relies on the enum having 16 consecutive members from 0, one for each 22.5° step.
+        Dim first As Geometry.Coordinates.Orientations = CType(i, Geometry.Coordinates.Orientations)
+
+        Dim angle As Double = Geometry.Coordinates.GetAngle(first)
+        Dim result As New List(Of Geometry.Coordinates.Orientations) From {first}
+
+        ' Reuses the parameter i as the loop counter; first has already been taken from it.
+        For i = 1 To 3
+
+            ' The next surfaces of the box are taken to lie 90° apart. For example, first at 0°
+            ' gives 90°, 180° and 270°, and the normalized lookup wraps angles past 360°.
+            angle += 90
+            Dim o As Geometry.Coordinates.Orientations = Geometry.Coordinates.GetNormalizedOrientation(angle)
+
+            result.Add(o)
+
+        Next
+
+        Return result
+
+    End Function
+
+    Private Function AreEqual(a As IEnumerable(Of Geometry.Coordinates.Orientations),
+                              b As IEnumerable(Of Geometry.Coordinates.Orientations)) As Boolean
+
+        ' Checks indices 0 to 3 only. Either side with fewer than four items throws.
+        Return Enumerable.Range(0, 4).All(Function(i As Integer) a(i) = b(i))
+
+    End Function
+
+End Class
+
+<TestClass()>
+Public Class OpeningThermalBridges
+
+    <ClassInitializeAttribute()>
+    Public Shared Sub Init(testContext As TestContext)
+        TestBed.Initialize(testContext, True)
+    End Sub
+
+    <TestInitialize()>
+    Public Sub TestInitialize()
+        Call Abbreviations.TestInitialize()
+    End Sub
+
+    <TestMethod()> Public Sub ThermalBridgesOfOpening()
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.Click(5, 5)
+
+        Call Architectural.Tests.Abbreviations.ClickDoorTool()
+        ' The first click lies 0.05 inside the wall line x = 0 of the 10×10 box. The next click
+        ' lies outside the box.
+        Call Architectural.Tests.Abbreviations.Click(0.05, 5)
+        Call Architectural.Tests.Abbreviations.Click(-1, 5)
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+
+        Dim thermalBridgesText As String =
+            prjh.Rooms.Single.ThermalBridges.Tabulate()
+
+        ' L picks the English or the Greek table for the active language. In each, rows follow the
+        ' alphabetical order of the localized names, so Base is row 1 in English but row 3 in
+        ' Greek.
+        Dim expectedLocalizedText As String =
+            Applications.SimpleLocalization.L("┌────┬──────────────┬──────────┬─────────────┬───────┬───────┬────────┐" & vbCrLf &
+                                 "│ Nr │ Name         │ RoomName │ ContactType │ Code  │ Psi   │ Length │" & vbCrLf &
+                                 "╞════╪══════════════╪══════════╪═════════════╪═══════╪═══════╪════════╡" & vbCrLf &
+                                 "│  1 │ DOOR_1_Base  │ Room 1   │ ToExterior  │ ΥΠ-27 │ 1.100 │  0.800 │" & vbCrLf &
+                                 "├────┼──────────────┼──────────┼─────────────┼───────┼───────┼────────┤" & vbCrLf &
+                                 "│  2 │ DOOR_1_Left  │ Room 1   │ ToExterior  │ ΛΠ-1  │ 0.050 │  2.200 │" & vbCrLf &
+                                 "├────┼──────────────┼──────────┼─────────────┼───────┼───────┼────────┤" & vbCrLf &
+                                 "│  3 │ DOOR_1_Right │ Room 1   │ ToExterior  │ ΛΠ-1  │ 0.050 │  2.200 │" & vbCrLf &
+                                 "├────┼──────────────┼──────────┼─────────────┼───────┼───────┼────────┤" & vbCrLf &
+                                 "│  4 │ DOOR_1_Top   │ Room 1   │ ToExterior  │ ΥΠ-1  │ 0.050 │  0.800 │" & vbCrLf &
+                                 "└────┴──────────────┴──────────┴─────────────┴───────┴───────┴────────┘",
+                                 "┌────┬──────────────────┬───────────┬─────────────┬───────┬───────┬────────┐" & vbCrLf &
+                                 "│ Nr │ Name             │ RoomName  │ ContactType │ Code  │ Psi   │ Length │" & vbCrLf &
+                                 "╞════╪══════════════════╪═══════════╪═════════════╪═══════╪═══════╪════════╡" & vbCrLf &
+                                 "│  1 │ ΠΟΡΤΑ_1_Αριστερά │ Δωμάτιο 1 │ ToExterior  │ ΛΠ-1  │ 0.050 │  2.200 │" & vbCrLf &
+                                 "├────┼──────────────────┼───────────┼─────────────┼───────┼───────┼────────┤" & vbCrLf &
+                                 "│  2 │ ΠΟΡΤΑ_1_Δεξιά    │ Δωμάτιο 1 │ ToExterior  │ ΛΠ-1  │ 0.050 │  2.200 │" & vbCrLf &
+                                 "├────┼──────────────────┼───────────┼─────────────┼───────┼───────┼────────┤" & vbCrLf &
+                                 "│  3 │ ΠΟΡΤΑ_1_Κάτω     │ Δωμάτιο 1 │ ToExterior  │ ΥΠ-27 │ 1.100 │  0.800 │" & vbCrLf &
+                                 "├────┼──────────────────┼───────────┼─────────────┼───────┼───────┼────────┤" & vbCrLf &
+                                 "│  4 │ ΠΟΡΤΑ_1_Πάνω     │ Δωμάτιο 1 │ ToExterior  │ ΥΠ-1  │ 0.050 │  0.800 │" & vbCrLf &
+                                 "└────┴──────────────────┴───────────┴─────────────┴───────┴───────┴────────┘")
+
+        ' Both sides are trimmed, so only leading or trailing whitespace may differ.
+        Call Assert.AreEqual(expectedLocalizedText.Trim(), thermalBridgesText.Trim())
+
+    End Sub
+
+End Class
+
+<TestClass()>
+Public Class ModelThermalBridges
+
+    <ClassInitializeAttribute()>
+    Public Shared Sub Init(testContext As TestContext)
+        TestBed.Initialize(testContext, True)
+    End Sub
+
+    <TestInitialize()>
+    Public Sub TestInitialize()
+        Call Abbreviations.TestInitialize()
+    End Sub
+
+    <TestMethod()> Public Sub DiscoveredBridges()
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 5, 5)
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.Click(2, 2)
+
+        Call Architectural.Tests.Abbreviations.ClickThermalBridgeTool(Architectural.Tests.Abbreviations.ThermalBridgeTypeToSelect.WithName)
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 5, 5, False, True)
+
+        Dim tabulatedBridges As String =
+            Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Architectural.Elements.ThermalBridge).Tabulate()
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+
+    End Sub
+
+End Class
+
+End Namespace

@@ -1,0 +1,60 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Applications
+Imports VelmeMex.Applications.MainForms
+Imports VelmeMex.Heating.Products
+Imports VelmeMex.Heating.Products.UI
+Imports VelmeMex.Products
+Imports VelmeMex.Products.UI
+Imports VelmeMex.Tests
+Imports VelmeMex.TSystem
+Imports VectorDraw.Professional.vdPrimaries
+
+<TestClass()>
+Public Class ProductForms
+
+    <ClassInitialize()>
+    Public Shared Sub Initialize(ByVal tc As TestContext)
+        ' ClassInitialize runs once before any test in this class, so all tests here share the
+        ' state TestBed sets up.
+        TestBed.Initialize(tc, True)
+    End Sub
+
+    <TestMethod()>
+    Public Sub InstantiateForms()
+        Dim frmSelectAccessories As New VelmeMex.Products.UI.frmSelectProjectProducts(Categories.Accessories, TestBed.Current.project)
+    End Sub
+
+    <TestMethod()>
+    Public Sub RadiatorsWizard()
+        Dim [lib] As New RadiatorTable
+        Dim frm As New VelmeMex.Heating.Products.UI.frmRadiatorWizard([lib], New VelmeMex.Units())
+    End Sub
+
+    <TestMethod()>
+    Public Sub pnlHeatPumpModel()
+        Dim pnl As New VelmeMex.Heating.Products.UI.pnlHeatPumpModelSpecific(New VelmeMex.Units())
+    End Sub
+
+    <TestMethod()>
+    Public Sub pnlRadiatorModel()
+        Dim pnlSpecific As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "")
+        Dim pnl As New VelmeMex.Heating.Products.UI.pnlRadiatorModels(pnlSpecific)
+    End Sub
+
+    <TestMethod()>
+    Public Sub pnlUFHPlateGeometry()
+        Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
+    End Sub
+
+    <TestMethod()>
+    Public Sub frmSelectLibProducts()
+        Dim domainCategories As List(Of Categories) = Manager.GetDomainCategories(VelmeMex.Products.Domain.Heating)
+        ' One browse form is built per heating-domain category, so a constructor failure for
+        ' any single category fails the whole test. An empty category list makes it pass with
+        ' nothing built.
+        domainCategories.ForEach(Sub(c)
+                                     Dim f As New VelmeMex.Products.UI.frmSelectLibProducts(New VelmeMex.Units(), VelmeMex.Products.UI.frmSelectLibProducts.Modes.Browse, Application.Current.Language, c)
+                                 End Sub)
+    End Sub
+
+End Class

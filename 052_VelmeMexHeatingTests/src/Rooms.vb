@@ -1,0 +1,154 @@
+Imports System.Windows.Forms
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Applications
+
+<TestClass()> Public Class Rooms
+
+	''' <summary>
+	''' Runs once for the whole class; the per-test setup is in TestInitialize.
+	''' </summary>
+	<ClassInitialize()> Public Shared Sub Init(testContext As TestContext)
+		VelmeMex.Tests.TestBed.Initialize(testContext, True)
+	End Sub
+
+	<TestInitialize()> Public Sub TestInitialize()
+		Abbreviations.TestInitialize()
+	End Sub
+
+	''' <summary>
+	''' A heating room must be created and removed together with its architectural room.
+	''' </summary>
+	<TestMethod()> Sub AddArchitecturalRoom_HeatingRoomIsAlsoAdded()
+		VelmeMex.Tests.Abbreviations.Reset()
+		Architectural.Tests.Abbreviations.ClickBuildingModelRibbonTab()
+		Architectural.Tests.Abbreviations.ClickTool("Room")
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 5.0)
+		' Clicking the first corner again closes the outline, giving a 5 by 5 square.
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+
+		Dim root As Architectural.Elements.Room = Architectural.Tests.Abbreviations.bld.Rooms.Last
+		Assert.AreEqual(1, Architectural.Tests.Abbreviations.bld.Rooms.Count)
+		Assert.AreEqual(1, Abbreviations.prjh.Rooms.Count)
+
+		Dim hroom As Room = prjh.GetRoom(root)
+		Assert.AreEqual(hroom.ArchRoom, root)
+
+		'Delete
+		Architectural.Tests.Abbreviations.ClickArrowTool()
+		' The point (1, 1) lies inside the square, so this click selects the new room.
+		Architectural.Tests.Abbreviations.Click(1.0, 1.0)
+		VelmeMex.Tests.Abbreviations.frm.ProcessKeyStroke(False, False, False, Keys.Delete)
+		Assert.AreEqual(0, Architectural.Tests.Abbreviations.bld.Rooms.Count)
+		' Deleting the architectural room must also drop its heating counterpart.
+		Assert.AreEqual(0, Abbreviations.prjh.Rooms.Count)
+	End Sub
+
+	<TestMethod()> Sub AddRoomInFloor_DeleteFloor_RoomShouldBeDeleted()
+		VelmeMex.Tests.Abbreviations.Reset()
+		' The floor is added first so that the room is drawn on it.
+		Dim archfloor As Architectural.Elements.Floor = Architectural.Tests.Abbreviations.AddFloor()
+		Architectural.Tests.Abbreviations.ClickBuildingModelRibbonTab()
+		Architectural.Tests.Abbreviations.ClickTool("Room")
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+
+		Dim archroom As Architectural.Elements.Room = Architectural.Tests.Abbreviations.bld.Rooms.Last
+		Assert.AreEqual(1, Architectural.Tests.Abbreviations.bld.Rooms.Count)
+		Assert.AreEqual(1, Abbreviations.prjh.Rooms.Count)
+
+		Dim hroom As Room = prjh.GetRoom(archroom)
+		Assert.AreEqual(hroom.ArchRoom, archroom)
+
+		' Removing the floor must remove its rooms from both the building and the heating
+		' project.
+		Architectural.Tests.Abbreviations.RemoveFloor()
+
+		Assert.AreEqual(0, Architectural.Tests.Abbreviations.bld.Rooms.Count)
+		Assert.AreEqual(0, Abbreviations.prjh.Rooms.Count)
+
+	End Sub
+
+	<TestMethod()> Sub RoomExpectedText()
+		Architectural.Tests.Abbreviations.bld.Elements.Clear()
+		Architectural.Tests.Abbreviations.bld.Rooms.Clear()
+		Architectural.Tests.Abbreviations.ClickRoomTool()
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.ClickArrowTool()
+		Architectural.Tests.Abbreviations.Click(1.0, 1.0)
+
+		Dim axroom As Architectural.Elements.Room = Architectural.Tests.Abbreviations.bld.ActiveFloor.Selection(0)
+		Dim hroom As Heating.Room = Abbreviations.prjh.GetRoom(axroom)
+		' The expected name is given in both languages, so the check holds in either one.
+		Assert.AreEqual(SimpleLocalization.L("Room 1", "Δωμάτιο 1"), axroom.Name)
+		Assert.AreEqual(Architectural.Tests.Abbreviations.bld.ActiveFlat, axroom.Flat)
+		Assert.IsTrue(axroom.IsHeated)
+		Assert.IsTrue(axroom.IsAirConditioned)
+		Assert.AreEqual(System.Drawing.Color.FromArgb(255, 255, 165, 000), axroom.Color)
+		Assert.AreEqual(axroom.Transparency, 90.0, 0.01)
+		Assert.AreEqual(20.0, axroom.Thita_i, 0.01)
+		Assert.AreEqual(25.0, axroom.Area, 0.01)
+		' Volume is area times height: 25 × 2.8 = 70.
+		Assert.AreEqual(70.0, axroom.Volume, 0.01)
+		Assert.AreEqual(axroom.Height, 2.8, 0.01)
+		' No load calculation runs in this test, so all loads are expected at zero.
+		Assert.AreEqual(hroom.QN, 0.0, 0.01)
+		Assert.AreEqual(hroom.QnCT, 0.0, 0.01)
+		Assert.AreEqual(hroom.QnCS, 0.0, 0.01)
+	End Sub
+
+	<TestMethod()> Sub AddRoom_SetFlatToNothing_SetBackToActiveFlat()
+		Architectural.Tests.Abbreviations.bld.Elements.Clear()
+		Architectural.Tests.Abbreviations.bld.Rooms.Clear()
+		Architectural.Tests.Abbreviations.ClickRoomTool()
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.ClickArrowTool()
+		Architectural.Tests.Abbreviations.Click(1.0, 1.0)
+
+		Dim axroom As Architectural.Elements.Room = Architectural.Tests.Abbreviations.bld.ActiveFloor.Selection(0)
+		Assert.AreEqual(Architectural.Tests.Abbreviations.bld.ActiveFlat, axroom.Flat)
+
+		' Simulates a property grid edit by passing the old value and then the new one.
+		Architectural.Tests.Abbreviations.pnl.Editor2dSimulatePropertyGridValueChange("ArchRoom.Flat", Architectural.Tests.Abbreviations.bld.ActiveFlat, Nothing)
+		Assert.IsNull(axroom.Flat)
+
+		' Another property is changed while the flat is empty, before the flat is set back.
+		Architectural.Tests.Abbreviations.pnl.Editor2dSimulatePropertyGridValueChange("ArchRoom.IsHeated", True, False)
+		Assert.IsFalse(axroom.IsHeated)
+
+		Architectural.Tests.Abbreviations.pnl.Editor2dSimulatePropertyGridValueChange("ArchRoom.Flat", Nothing, Architectural.Tests.Abbreviations.bld.ActiveFlat)
+		Assert.AreEqual(Architectural.Tests.Abbreviations.bld.ActiveFlat, axroom.Flat)
+	End Sub
+
+	<TestMethod()> Sub AddRoom_MakeItUnheated()
+		Architectural.Tests.Abbreviations.bld.Elements.Clear()
+		Architectural.Tests.Abbreviations.bld.Rooms.Clear()
+		Architectural.Tests.Abbreviations.ClickRoomTool()
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 0.0)
+		Architectural.Tests.Abbreviations.Click(5.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 5.0)
+		Architectural.Tests.Abbreviations.Click(0.0, 0.0)
+		Architectural.Tests.Abbreviations.ClickArrowTool()
+		Architectural.Tests.Abbreviations.Click(1.0, 1.0)
+
+		Dim axroom As Architectural.Elements.Room = Architectural.Tests.Abbreviations.bld.Rooms.Last
+		Assert.IsTrue(axroom.IsHeated)
+
+		Architectural.Tests.Abbreviations.pnl.Editor2dSimulatePropertyGridValueChange("ArchRoom.IsHeated", True, False)
+		Assert.IsFalse(axroom.IsHeated)
+	End Sub
+End Class

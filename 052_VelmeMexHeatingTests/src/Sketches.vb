@@ -1,0 +1,48 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Applications
+Imports VelmeMex.Applications.MainForms
+Imports VelmeMex.Architectural.Sketches
+Imports VelmeMex.Geometry
+Imports VelmeMex.Heating
+Imports VelmeMex.Licensing
+Imports VelmeMex.Products
+Imports VelmeMex.Tests
+Imports VelmeMex.TSystem
+Imports VectorDraw.Professional.vdCollections
+Imports VectorDraw.Professional.vdObjects
+Imports VectorDraw.Professional.vdPrimaries
+
+<TestClass()>
+Public Class Sketches
+
+    <ClassInitialize()>
+    Public Shared Sub Init(ByVal testContext As TestContext)
+        TestBed.Initialize(testContext, True)
+    End Sub
+
+    <TestMethod()>
+    Public Sub FCUSketch_HasCorrectLegend()
+        Dim frm As frmProjectMain = TestBed.Current.mainForm
+        frm.ClickRibbonTab("TabModel")
+        frm.ClickRibbonButton("FCUTool")
+        Dim pnlBM As Architectural.UI.pnlBuildingModel = TryCast(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
+        ' The click at the origin uses the FCUTool selected just above, so the button must be
+        ' clicked before the editor click.
+        pnlBM.Editor2dClick(0, 0, System.Windows.Forms.MouseButtons.Left, System.Windows.Forms.Keys.None)
+        ' The new figure's sketch is taken as the last one of the active floor sketch, which
+        ' relies on the click appending it to the end.
+        Dim sk As Sketch = pnlBM.ActiveFloorSketch.Sketches.Last
+        ' Every figure in the placed sketch must carry a non-blank label.
+        Dim noLabeledFigures As List(Of vdFigure) = (From fig As vdFigure In sk.Figures Where String.IsNullOrWhiteSpace(fig.Label)).ToList
+        Assert.AreEqual(0, noLabeledFigures.Count)
+        ' At least one figure must carry exactly the label "018". Any other label does not
+        ' count.
+        Dim tags As List(Of vdFigure) = (From fig As vdFigure In sk.Figures Where fig.Label = "018").ToList
+        Assert.IsTrue(tags.Count > 0)
+    End Sub
+
+    <TestMethod()>
+    Public Sub TagTextAngle()
+    End Sub
+
+End Class

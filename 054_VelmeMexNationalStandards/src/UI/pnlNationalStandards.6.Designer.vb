@@ -1,0 +1,75 @@
+Namespace UI
+Partial Class pnlNationalStandards
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents MyTree As System.Windows.Forms.TreeView
+    Friend WithEvents tbcUsages As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents tabDHW As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents groupDailyDHWConsumption As System.Windows.Forms.GroupBox
+    Friend WithEvents labelDHWPerPersonPerDay2 As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolVDHW4 As System.Windows.Forms.Label
+    Friend WithEvents labelUnitLitPerPersonPerDay2 As System.Windows.Forms.Label
+    Friend WithEvents textlit_per_m2_per_day As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolVDHW5 As System.Windows.Forms.Label
+    Friend WithEvents textlit_Per_Person_PER_Day As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelDHWPerM2perDay2 As System.Windows.Forms.Label
+    Friend WithEvents labelUnitLitPerM2Perday2 As System.Windows.Forms.Label
+    Friend WithEvents cbLibBuildingUsageDHW As System.Windows.Forms.ComboBox
+    Friend WithEvents groupAnnualDHWConsumption As System.Windows.Forms.GroupBox
+    Friend WithEvents pnlDHW_ANNUAL_CONSUMPTION_INDEX_1 As System.Windows.Forms.Panel
+    Friend WithEvents labelUnitM3PerM2PerRoomPerYear As System.Windows.Forms.Label
+    Friend WithEvents pnlDHW_ANNUAL_CONSUMPTION_INDEX_2 As System.Windows.Forms.Panel
+    Friend WithEvents labelUnitM3PerM2PerBedPerYear As System.Windows.Forms.Label
+    Friend WithEvents pnlDHW_ANNUAL_CONSUMPTION_INDEX_0 As System.Windows.Forms.Panel
+    Friend WithEvents textAnnualConsumtionM3 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelUnitM3PerM2perYear2 As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolVDHW6 As System.Windows.Forms.Label
+    Friend WithEvents optDHW_ANNUAL_CONSUMPTION_INDEX_2 As System.Windows.Forms.RadioButton
+    Friend WithEvents optDHW_ANNUAL_CONSUMPTION_INDEX_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents optDHW_ANNUAL_CONSUMPTION_INDEX_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents groupTypicalDomesticHotWaterConsumption As System.Windows.Forms.GroupBox
+    Friend WithEvents UltraTabSharedControlsPage1 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents tabWorkHours As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents textLAST_MONTH As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textFIRST_MONTH As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textMonths_Per_Year As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textDays_Per_Week As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textHours_Per_Day As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelEndMonth As System.Windows.Forms.Label
+    Friend WithEvents labelStartMonth As System.Windows.Forms.Label
+    Friend WithEvents labelMonthlyWorkingPeriod As System.Windows.Forms.Label
+    Friend WithEvents labelDaysPerWeek As System.Windows.Forms.Label
+    Friend WithEvents labelWorkHours As System.Windows.Forms.Label
+    Friend WithEvents tabTemperatures As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents groupRelativeHumidity As System.Windows.Forms.GroupBox
+    Friend WithEvents textX_i_c As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textX_i_h As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSummerPeriod2 As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolThitaC2 As System.Windows.Forms.Label
+    Friend WithEvents labelWinterPeriod2 As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolThitaH2 As System.Windows.Forms.Label
+    Friend WithEvents groupDesignTemperatures As System.Windows.Forms.GroupBox
+    Friend WithEvents textthita_i_c As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textthita_i_h As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelUnitTemperature2 As System.Windows.Forms.Label
+    Friend WithEvents labelSummerPeriod As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolThitaC As System.Windows.Forms.Label
+    Friend WithEvents labelUnitTemperature As System.Windows.Forms.Label
+    Friend WithEvents labelWinterPeriod As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolThitaH As System.Windows.Forms.Label
+    Friend WithEvents tabVentilation As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents groupVentilation As System.Windows.Forms.GroupBox
+    Friend WithEvents textM3_PER_HOUR_PER_M2 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textM3_PER_HOUR_PER_PERSON As System.Windows.Forms.NumericUpDown
+    Friend WithEvents textPERSONS_PER_100M2 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelUnitm3PerhPerm2 As System.Windows.Forms.Label
+    Friend WithEvents labelRequiredVentilation2 As System.Windows.Forms.Label
+    Friend WithEvents labelUnitm3perHperPerson As System.Windows.Forms.Label
+    Friend WithEvents labelRequiredVentilation As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolVpeople2 As System.Windows.Forms.Label
+    Friend WithEvents labelUnitPersonsPer100m2 As System.Windows.Forms.Label
+    Friend WithEvents labelPersonPer100m2FloorSurface As System.Windows.Forms.Label
+    Friend WithEvents labelSymbolVpeople As System.Windows.Forms.Label
+End Class
+End Namespace

@@ -1,0 +1,61 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Tests
+Imports VelmeMex.Architectural.Tests
+Imports VelmeMex.Piping.Elements
+
+Namespace Tests
+<TestClass> Public Class InstantiatePanelsAndForms
+
+    <ClassInitialize>
+    Public Shared Sub Initialize(ByVal tc As TestContext)
+        TestBed.Initialize(tc, True)
+    End Sub
+
+    ''' <summary>
+    ''' These tests have no assertions; a test passes when the panel or form is built without
+    ''' throwing.
+    ''' </summary>
+    <TestMethod>
+    Public Sub ValveKvs()
+        Dim valvePanel = New Products.UI.pnlValveKVs(New Units())
+    End Sub
+
+    <TestMethod>
+    Public Sub PipingModels()
+        Dim libProductsPanel = New VelmeMex.Products.UI.pnlLibProducts({VelmeMex.Products.Categories.Pipes}, "")
+        Dim modelsPanel = New Products.UI.pnlPipingModels(libProductsPanel)
+    End Sub
+
+    <Ignore, TestMethod>
+    Public Sub frmSelectAccessory()
+        Dim accessoryDialog = New Products.UI.frmSelectAccessory(New Units(), True, Nothing)
+    End Sub
+
+    <TestMethod>
+    Public Sub pnlPipingSystems()
+        Dim systemsPanel = New UI.pnlPipingSystems(Abbreviations.prji)
+    End Sub
+
+    <Ignore, TestMethod>
+    Public Sub pnlLibPipingSystems()
+        Dim libSystemsPanel = New Piping.Libraries.UI.pnlLibPipingSystems(Piping.Libraries.UI.pnlLibPipingSystems.Modes.SelectSystems)
+        Dim tester = New ControlTester(libSystemsPanel)
+        Dim nodes = tester.GetTreeViewTester("").FlattenNodes()
+    End Sub
+
+    <Ignore, TestMethod>
+    Public Sub frmElementAccessories_NonPipe()
+        frm.ClickBuildingModelRibbonTab()
+        frm.ClickRibbonButtonLike("ManifoldTool")
+        pnl.Editor2dClick(1.2, 3.4, MouseButtons.Left, Keys.None)
+        Dim man = CType(bld.Elements.LastItem, Manifold)
+        Dim accessoriesDialog = New UI.frmElementAccessories(Abbreviations.prji, man, Nothing, Nothing)
+    End Sub
+
+    <TestMethod>
+    Public Sub pnlPumpModel()
+        Dim pumpPanel = New Products.UI.pnlPumpModelSpecific(New Units(), Applications.Application.Current.Language)
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,84 @@
+Imports VelmeMex.Tests
+Imports VelmeMex.Piping.Products
+Imports VelmeMex.Piping.Tests
+Imports System.IO
+Imports VelmeMex.Projects
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+
+Namespace Tests
+<TestClass()>
+Public Class PipingSystems
+    <ClassInitializeAttribute()>
+    Public Shared Sub Initialize(ByVal tc As TestContext)
+        Tests.TestBed.Initialize(tc, True)
+    End Sub
+
+    <TestInitialize()>
+    Public Sub Init()
+        ' Clearing the building keeps piping systems from an earlier test out of this one.
+        VelmeMex.Architectural.Tests.Abbreviations.ClearBuilding()
+    End Sub
+
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub AddAllPossiblePipingSystemTypes()
+        Dim errors As New List(Of String)
+        ' PVCPipe_Glue_Plumbing is left out here and checked only by the drainage test.
+        Dim types = Abbreviations.prji.GetPipingSystemTypes.Except({PipingSystem.Types.PVCPipe_Glue_Plumbing}).ToList
+        types.ForEach(Sub(pst)
+                          Dim pipingSystem = Tests.Abbreviations.PipingSystemsPanel.AddPipingSystem(pst, False)
+
+                          Dim compatiblefittingTypesAccessories = (From ft In pipingSystem.CompatibleFittingTypes Select pipingSystem.FittingFamily(ft)).ToList
+                          Dim compatiblefittingTypesAccessoriesNotNull = (From ft In pipingSystem.CompatibleFittingTypes Select Tuple.Create(ft, pipingSystem.FittingFamily(ft))).ToList
+
+                          errors.AddRange((From t In compatiblefittingTypesAccessoriesNotNull Where t.Item2 Is Nothing Select $"For SystemType = {pst.ToString} {t.Item1.ToString} = null").ToList)
+                          ' Only groups of three or more fitting types sharing one table GUID are
+                          ' reported. For example, if Coupling and Reducer share a table, that
+                          ' passes, but a third type on the same table is reported.
+                          errors.AddRange((From g In (From t In compatiblefittingTypesAccessoriesNotNull Where t.Item2 IsNot Nothing).GroupBy(Function(t) t.Item2.guid) Where g.Count > 2 Select $"For SystemType = {pst.ToString} {String.Join(", ", g.Select(Function(i) i.Item1.ToString).ToList)} got the same fitting table").ToList)
+
+                      End Sub)
+
+        ' Errors are gathered over all system types first, so every type gets added before the
+        ' test fails.
+        Assert.AreEqual(0, errors.Count)
+
+        Dim fullpathTemp = Path.GetTempFileName
+        Abbreviations.project.Save(fullpathTemp)
+        Tests.TestBed.Current.project.Unlock()
+        ' This starts at a value other than Ok, so the assert below passes only if OpenProject
+        ' sets the result to Ok.
+        Dim opResult = Project.OpenProjectResult.OtherInstanceLocked
+        Tests.TestBed.Current.OpenProject(fullpathTemp, opResult)
+        Assert.AreEqual(Project.OpenProjectResult.Ok, opResult)
+
+    End Sub
+
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub DrainagePipingSystemHasTheCorrectFittingTypes()
+        Dim ps1 = New PipingSystem(PipingSystem.Types.PVCPipe_Glue_Plumbing)
+        Dim ps2 = New PipingSystem(PipingSystem.Types.PolypropylenePipe_Push_Fit_Plumbing)
+        Dim required = New List(Of PipingSystem.FittingTypes) From {PipingSystem.FittingTypes.Coupling,
+PipingSystem.FittingTypes.StopEnd,
+PipingSystem.FittingTypes.Reducer,
+PipingSystem.FittingTypes.Elbow105ForDrainage,
+PipingSystem.FittingTypes.Elbow120ForDrainage,
+PipingSystem.FittingTypes.Elbow135,
+PipingSystem.FittingTypes.Elbow157ForDrainage,
+PipingSystem.FittingTypes.Elbow87ForDrainage,
+PipingSystem.FittingTypes.Taf135ForDrainage,
+PipingSystem.FittingTypes.Taf157ForDrainage,
+PipingSystem.FittingTypes.Taf87ForDrainage,
+PipingSystem.FittingTypes.Cross67ForDrainage,
+ PipingSystem.FittingTypes.Cross67CornerForDrainage}
+
+        ' Matching counts plus membership mean the system offers exactly these 13 types, as long
+        ' as CompatibleFittingTypes holds no duplicates.
+        Assert.AreEqual(required.Count, ps1.CompatibleFittingTypes.Count)
+        Assert.AreEqual(required.Count, ps2.CompatibleFittingTypes.Count)
+        ps1.CompatibleFittingTypes.ToList.ForEach(Sub(f) Assert.IsTrue(required.Contains(f)))
+        ps2.CompatibleFittingTypes.ToList.ForEach(Sub(f) Assert.IsTrue(required.Contains(f)))
+    End Sub
+
+
+End Class
+End Namespace

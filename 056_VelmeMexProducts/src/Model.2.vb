@@ -1,0 +1,278 @@
+Option Strict On
+Imports VelmeMex.DataTypes
+Imports VelmeMex.Drawings
+Imports VelmeMex.TSystem.ComponentModel
+Imports VelmeMex.Products.Pricing
+Imports VectorDraw.Geometry
+Imports VectorDraw.Professional.vdObjects
+Imports VectorDraw.Serialize
+Imports VelmeMex.Units
+Imports System.Xml.Serialization
+
+''' <summary>
+''' Specifies to which domain(s) of engineering a category or a product
+''' belongs.
+''' </summary>
+Public Enum Domain
+    ''' <summary>
+    ''' Common is the first member, so it has the value 0 and is what an unset Domain holds.
+    ''' </summary>
+    Common
+
+    ''' <summary>
+    ''' Specifies that the component belongs to heating/mechanical domain.
+    ''' </summary>
+    Heating
+    ''' <summary>
+    ''' Specifies that the component belongs to electrical engineering domain.
+    ''' </summary>
+    Electrical
+    ''' <summary>
+    ''' Specifies that the component belongs to elevators domain.
+    ''' </summary>
+    Elevator
+    ''' <summary>
+    ''' FireFighthing
+    ''' </summary>
+    FireFighthing
+    ''' <summary>
+    ''' Fire Alarm
+    ''' </summary>
+    FireProtection
+    ''' <summary>
+    ''' AirConditioning
+    ''' </summary>
+    AirConditioning
+
+    Lift
+
+    Plumbing
+
+    ''' <summary>
+    ''' Specifies that the component belongs to piping domain.
+    ''' </summary>
+    Piping
+End Enum
+
+''' <summary>
+''' No member has the value 0, so a Categories field that was never assigned matches no named
+''' category.
+''' </summary>
+Public Enum Categories
+    ''' <summary>Radiators.</summary>
+    <Attributes.Domain(Domain.Heating)> Radiators = 1
+
+    ''' <summary>Heating boilers.</summary>
+    <Attributes.Domain(Domain.Heating)> HeatingBoilers
+    ''' <summary>Burners.</summary>
+
+    <Attributes.Domain(Domain.Heating)> Burners
+    ''' <summary>Expansion Tanks.</summary>
+    <Attributes.Domain(Domain.Heating)> ExpansionTanks
+
+    ''' <summary>
+    ''' Values 5 and 6 are skipped. The run then ends at ApartmentManifolds = 15, just below
+    ''' RigidPipes = 16. A member appended to this run would take 16 and silently share its value,
+    ''' because Visual Basic allows duplicate enum values.
+    ''' </summary>
+    <Attributes.Domain(Domain.Heating)> HeatPumps = 7
+    <Attributes.Domain(Domain.Heating)> AHUs
+    <Attributes.Domain(Domain.Heating)> FCUs
+    <Attributes.Domain(Domain.Heating)> Chillers
+    <Attributes.Domain(Domain.Heating)> DHWBoilers
+    ''' <summary>
+    ''' The domain of a category comes from its attribute, not from the numeric block it sits in.
+    ''' </summary>
+    <Attributes.Domain(Domain.Heating)> FireFightingSystems
+    <Attributes.Domain(Domain.Heating)> DrainTubes
+    <Attributes.Domain(Domain.Heating)> TubesInsulation
+    <Attributes.Domain(Domain.Heating)> ApartmentManifolds
+
+    ''' <summary>
+    ''' Specifies that the component category belongs to piping domain.
+    ''' </summary>
+    <Attributes.Domain(Domain.Piping)> RigidPipes = 16
+    ''' <summary>
+    ''' Specifies that the component category belongs to piping domain.
+    ''' </summary>
+    <Attributes.Domain(Domain.Piping)> FlexiblePipes
+
+    ''' <summary>
+    ''' Specifies that the component category belongs to piping domain.
+    ''' </summary>
+    <Attributes.Domain(Domain.Piping)> DrainagePipes
+
+    ''' <summary>
+    ''' Specifies that the component category belongs to piping domain.
+    ''' </summary>
+    <Attributes.Domain(Domain.Piping)> FlexibleDucts = 31
+
+    ''' <summary>
+    ''' Specifies that the component category belongs to piping domain.
+    ''' </summary>
+    <Attributes.Domain(Domain.Piping)> RoundDucts
+
+    ''' <summary>
+    ''' Specifies that the component category belongs to piping domain.
+    ''' </summary>
+    <Attributes.Domain(Domain.Piping)> RectangularDucts
+
+    ''' <summary>
+    ''' GasBoilers = 19 and BoilerRoomManifolds = 20 continue on from DrainagePipes = 18. They are
+    ''' written after the ducts (31 to 33), but only the explicit values count, not the order in the
+    ''' source.
+    ''' </summary>
+    <Attributes.Domain(Domain.Common)> GasBoilers = 19
+    <Attributes.Domain(Domain.Common)> BoilerRoomManifolds
+
+    ''' <summary>
+    ''' CirculatorPumps to PressureRisePumps take 21 to 23. BufferTanks = 24 restates the value it
+    ''' would get anyway.
+    ''' </summary>
+    <Attributes.Domain(Domain.Heating)> CirculatorPumps = 21
+    <Attributes.Domain(Domain.Heating)> SewageLiftPumps
+    <Attributes.Domain(Domain.Heating)> PressureRisePumps
+
+    <Attributes.Domain(Domain.Heating)> BufferTanks = 24
+
+    <Attributes.Domain(Domain.AirConditioning)> DXAirConditionerSplitSystems = 91
+
+    ''' <summary>
+    ''' Indoors is written before Outdoors, yet Outdoors has the lower value, 92. Comparisons or
+    ''' sorts by value follow the numbers, not the source order.
+    ''' </summary>
+    <Attributes.Domain(Domain.AirConditioning)> DXAirConditionerIndoors = 93
+    <Attributes.Domain(Domain.AirConditioning)> DXAirConditionerOutdoors = 92
+
+    ''' <summary>
+    ''' Fans = 103, AirDiffusers = 104 and HeatRecoveryVentilators = 105.
+    ''' </summary>
+    <Attributes.Domain(Domain.AirConditioning)> Fans = 103
+    <Attributes.Domain(Domain.AirConditioning)> AirDiffusers
+    <Attributes.Domain(Domain.AirConditioning)> HeatRecoveryVentilators
+
+    ''' <summary>
+    ''' Sprinklers = 201 through FireDetectionPanels = 207.
+    ''' </summary>
+    <Attributes.Domain(Domain.FireFighthing)> Sprinklers = 201
+    <Attributes.Domain(Domain.FireFighthing)> FireHoseReelCabinets
+    <Attributes.Domain(Domain.FireFighthing)> FireExtinguishers
+    <Attributes.Domain(Domain.FireFighthing)> EmergencyLights
+    <Attributes.Domain(Domain.FireFighthing)> FireDetectors
+    <Attributes.Domain(Domain.FireFighthing)> CallPoints
+    <Attributes.Domain(Domain.FireFighthing)> FireDetectionPanels
+
+    ''' <summary>
+    ''' Luminaires = 302 through Batteries = 309. Value 301 is unused.
+    ''' </summary>
+    <Attributes.Domain(Domain.Electrical)> Luminaires = 302
+    <Attributes.Domain(Domain.Electrical)> PVModules
+    <Attributes.Domain(Domain.Electrical)> PVInverters
+    <Attributes.Domain(Domain.Electrical)> Transformers
+    <Attributes.Domain(Domain.Electrical)> DieselGeneratorSets
+    <Attributes.Domain(Domain.Electrical)> UninteruptedPowerSupplies
+    <Attributes.Domain(Domain.Electrical)> ElectricMotors
+    <Attributes.Domain(Domain.Electrical)> Batteries
+
+    <Attributes.Domain(Domain.Heating)> UFHPlates = 401
+
+    ''' <summary>
+    ''' WashBasins = 501 through WaterSupplyWaiting = 514. The next block starts at 521.
+    ''' </summary>
+    <Attributes.Domain(Domain.Plumbing)> WashBasins = 501
+    <Attributes.Domain(Domain.Plumbing)> Toilets
+    <Attributes.Domain(Domain.Plumbing)> BathTubs
+    <Attributes.Domain(Domain.Plumbing)> Showers
+    <Attributes.Domain(Domain.Plumbing)> Bidets
+    <Attributes.Domain(Domain.Plumbing)> Sinks
+    <Attributes.Domain(Domain.Plumbing)> GardenTaps
+    <Attributes.Domain(Domain.Plumbing)> Washers
+    <Attributes.Domain(Domain.Plumbing)> DishWashers
+    <Attributes.Domain(Domain.Plumbing)> BedpanWashers
+    <Attributes.Domain(Domain.Plumbing)> Urinals
+    <Attributes.Domain(Domain.Plumbing)> WaterCoolers
+    <Attributes.Domain(Domain.Plumbing)> WaterMeters
+    <Attributes.Domain(Domain.Plumbing)> WaterSupplyWaiting
+
+    <Attributes.Domain(Domain.Plumbing)> ElectricWaterHeaters = 521
+
+
+    <Attributes.Domain(Domain.Plumbing)> SolarWaterHeaters
+    <Attributes.Domain(Domain.Plumbing)> SolarCollectors
+    <Attributes.Domain(Domain.Plumbing)> SolarKits
+
+    ''' <summary>
+    ''' GullyTraps = 531 through FireHoseReelCabinetsPlumbing = 536. That last member sits in this
+    ''' numeric block but is tagged FireFighthing.
+    ''' </summary>
+    <Attributes.Domain(Domain.Plumbing)> GullyTraps = 531
+    <Attributes.Domain(Domain.Plumbing)> FloorGullies
+    <Attributes.Domain(Domain.Plumbing)> InterceptorTraps
+    <Attributes.Domain(Domain.Plumbing)> NonReturnValves
+    <Attributes.Domain(Domain.Plumbing)> RainWaterPipes
+    <Attributes.Domain(Domain.FireFighthing)> FireHoseReelCabinetsPlumbing
+
+    <Attributes.Domain(Domain.Heating)> SanitaryManifolds = 541
+    <Attributes.Domain(Domain.Heating)> CustomMadeManifolds
+
+    ''' <summary>
+    ''' Pistons = 1001 through LiftMachines = 1008, all tagged Lift rather than Elevator.
+    ''' </summary>
+    <Attributes.Domain(Domain.Lift)> Pistons = 1001
+
+    <Attributes.Domain(Domain.Lift)> Rails
+    <Attributes.Domain(Domain.Lift)> WireRopes
+    <Attributes.Domain(Domain.Lift)> OilPumpMotors
+    <Attributes.Domain(Domain.Lift)> OilPumps
+    <Attributes.Domain(Domain.Lift)> PistonPulleys
+    <Attributes.Domain(Domain.Lift)> ElasticTubes
+    <Attributes.Domain(Domain.Lift)> LiftMachines
+
+    ''' <summary>
+    ''' PipeAccessories stands alone at 10001, well clear of every other block.
+    ''' </summary>
+    <Attributes.Domain(Domain.Common)> PipeAccessories = 10001
+
+End Enum
+
+Namespace Pricing
+''' <summary>
+''' Defines an interface for a catalogue containing pricing information about products.
+''' </summary>
+Public Interface IProductPricingCatalogue
+    ''' <summary>
+    ''' The supplier is chosen per category, unlike GetGenericSupplier, which takes no argument.
+    ''' </summary>
+    Function GetDefaultSupplier(ByVal category As Categories) As Supplier
+
+    Function GetGenericSupplier() As Supplier
+
+    Function Exists(ByVal i As Item) As Boolean
+
+    ''' <summary>
+    ''' Checks if a given model is contained in the catalogue.
+    ''' </summary>
+    Function Exists(ByVal Product As Model) As Boolean
+    ''' <summary>
+    ''' Each Exists overload is chosen at compile time from the static type of its argument.
+    ''' </summary>
+    Function Exists(ByVal SupplierItem As Supplier.SupplierItem) As Boolean
+
+    Function Exists(ByVal Supplier As Supplier) As Boolean
+
+    Function GetSupplier(ByVal supplierGuid As String) As Supplier
+
+    ''' <summary>
+    ''' Returns the items of a particular model.
+    ''' </summary>
+    Function GetSupplierItems(modelGuid As String) As ExtendedList(Of VelmeMex.Products.Pricing.Supplier.SupplierItem)
+
+    ''' <summary>
+    ''' The lookup needs both the model guid and the supplier guid, since one model can have items
+    ''' from several suppliers.
+    ''' </summary>
+    Function GetSupplierItem(modelGuid As String, supplierGuid As String) As VelmeMex.Products.Pricing.Supplier.SupplierItem
+    Function GetItem(modelGuid As String) As VelmeMex.Products.Pricing.Item
+End Interface
+
+End Namespace

@@ -1,0 +1,155 @@
+Namespace UI
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class pnlProductModels
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim Appearance9 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance10 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance1 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance2 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance3 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance7 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance4 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance5 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance6 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance8 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance11 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Dim Appearance12 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
+        Me.GridModels = New Infragistics.Win.UltraWinGrid.UltraGrid()
+        Me.cmnuModels = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.cmnuCutModels = New System.Windows.Forms.ToolStripMenuItem()
+        Me.cmnuCopyModels = New System.Windows.Forms.ToolStripMenuItem()
+        Me.cmnuPasteModels = New System.Windows.Forms.ToolStripMenuItem()
+        CType(Me.GridModels, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.cmnuModels.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GridModels
+        '
+        Appearance9.BackColor = System.Drawing.SystemColors.Window
+        Appearance9.BorderColor = System.Drawing.SystemColors.InactiveCaption
+        Me.GridModels.DisplayLayout.Appearance = Appearance9
+        Me.GridModels.DisplayLayout.BorderStyle = Infragistics.Win.UIElementBorderStyle.Solid
+        Appearance10.BackColor = System.Drawing.SystemColors.ActiveBorder
+        Appearance10.BackColor2 = System.Drawing.SystemColors.ControlDark
+        Appearance10.BackGradientStyle = Infragistics.Win.GradientStyle.Vertical
+        Appearance10.BorderColor = System.Drawing.SystemColors.Window
+        Me.GridModels.DisplayLayout.GroupByBox.Appearance = Appearance10
+        Appearance1.ForeColor = System.Drawing.SystemColors.GrayText
+        Me.GridModels.DisplayLayout.GroupByBox.BandLabelAppearance = Appearance1
+        Me.GridModels.DisplayLayout.GroupByBox.BorderStyle = Infragistics.Win.UIElementBorderStyle.Solid
+        Me.GridModels.DisplayLayout.GroupByBox.Hidden = True
+        Appearance2.BackColor = System.Drawing.SystemColors.ControlLightLight
+        Appearance2.BackColor2 = System.Drawing.SystemColors.Control
+        Appearance2.BackGradientStyle = Infragistics.Win.GradientStyle.Horizontal
+        Appearance2.ForeColor = System.Drawing.SystemColors.GrayText
+        Me.GridModels.DisplayLayout.GroupByBox.PromptAppearance = Appearance2
+        Me.GridModels.DisplayLayout.MaxColScrollRegions = 1
+        Me.GridModels.DisplayLayout.MaxRowScrollRegions = 1
+        Appearance3.BackColor = System.Drawing.SystemColors.Window
+        Appearance3.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.GridModels.DisplayLayout.Override.ActiveCellAppearance = Appearance3
+        Appearance7.BackColor = System.Drawing.SystemColors.Highlight
+        Appearance7.ForeColor = System.Drawing.SystemColors.HighlightText
+        Me.GridModels.DisplayLayout.Override.ActiveRowAppearance = Appearance7
+        Me.GridModels.DisplayLayout.Override.BorderStyleCell = Infragistics.Win.UIElementBorderStyle.Dotted
+        Me.GridModels.DisplayLayout.Override.BorderStyleRow = Infragistics.Win.UIElementBorderStyle.Dotted
+        Appearance4.BackColor = System.Drawing.SystemColors.Window
+        Me.GridModels.DisplayLayout.Override.CardAreaAppearance = Appearance4
+        Appearance5.BorderColor = System.Drawing.Color.Silver
+        Appearance5.TextTrimming = Infragistics.Win.TextTrimming.EllipsisCharacter
+        Me.GridModels.DisplayLayout.Override.CellAppearance = Appearance5
+        Me.GridModels.DisplayLayout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.EditAndSelectText
+        Me.GridModels.DisplayLayout.Override.CellPadding = 0
+        Appearance6.BackColor = System.Drawing.SystemColors.Control
+        Appearance6.BackColor2 = System.Drawing.SystemColors.ControlDark
+        Appearance6.BackGradientAlignment = Infragistics.Win.GradientAlignment.Element
+        Appearance6.BackGradientStyle = Infragistics.Win.GradientStyle.Horizontal
+        Appearance6.BorderColor = System.Drawing.SystemColors.Window
+        Me.GridModels.DisplayLayout.Override.GroupByRowAppearance = Appearance6
+        Appearance8.TextHAlignAsString = "Left"
+        Me.GridModels.DisplayLayout.Override.HeaderAppearance = Appearance8
+        Me.GridModels.DisplayLayout.Override.HeaderClickAction = Infragistics.Win.UltraWinGrid.HeaderClickAction.SortMulti
+        Me.GridModels.DisplayLayout.Override.HeaderStyle = Infragistics.Win.HeaderStyle.WindowsXPCommand
+        Appearance11.BackColor = System.Drawing.SystemColors.Window
+        Appearance11.BorderColor = System.Drawing.Color.Silver
+        Me.GridModels.DisplayLayout.Override.RowAppearance = Appearance11
+        Me.GridModels.DisplayLayout.Override.RowSelectors = Infragistics.Win.DefaultableBoolean.[False]
+        Appearance12.BackColor = System.Drawing.SystemColors.ControlLight
+        Me.GridModels.DisplayLayout.Override.TemplateAddRowAppearance = Appearance12
+        Me.GridModels.DisplayLayout.ScrollBounds = Infragistics.Win.UltraWinGrid.ScrollBounds.ScrollToFill
+        Me.GridModels.DisplayLayout.ScrollStyle = Infragistics.Win.UltraWinGrid.ScrollStyle.Immediate
+        Me.GridModels.DisplayLayout.ViewStyleBand = Infragistics.Win.UltraWinGrid.ViewStyleBand.OutlookGroupBy
+        Me.GridModels.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.GridModels.Location = New System.Drawing.Point(0, 0)
+        Me.GridModels.Name = "GridModels"
+        Me.GridModels.Size = New System.Drawing.Size(845, 618)
+        Me.GridModels.TabIndex = 45
+        Me.GridModels.Text = "GridModels"
+        Me.GridModels.UpdateMode = Infragistics.Win.UltraWinGrid.UpdateMode.OnCellChange
+        '
+        'cmnuModels
+        '
+        Me.cmnuModels.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmnuCutModels, Me.cmnuCopyModels, Me.cmnuPasteModels})
+        Me.cmnuModels.Name = "cmnuModels"
+        Me.cmnuModels.Size = New System.Drawing.Size(173, 70)
+        '
+        'cmnuCutModels
+        '
+        Me.cmnuCutModels.Name = "cmnuCutModels"
+        Me.cmnuCutModels.Size = New System.Drawing.Size(172, 22)
+        Me.cmnuCutModels.Text = "cmnuCutModels"
+        '
+        'cmnuCopyModels
+        '
+        Me.cmnuCopyModels.Name = "cmnuCopyModels"
+        Me.cmnuCopyModels.Size = New System.Drawing.Size(172, 22)
+        Me.cmnuCopyModels.Text = "cmnuCopyModels"
+        '
+        'cmnuPasteModels
+        '
+        Me.cmnuPasteModels.Name = "cmnuPasteModels"
+        Me.cmnuPasteModels.Size = New System.Drawing.Size(172, 22)
+        Me.cmnuPasteModels.Text = "cmnuPasteModels"
+        '
+        'pnlProductModels
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.GridModels)
+        Me.Name = "pnlProductModels"
+        Me.Size = New System.Drawing.Size(845, 618)
+        CType(Me.GridModels, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.cmnuModels.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents GridModels As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents cmnuModels As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmnuCutModels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnuCopyModels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmnuPasteModels As System.Windows.Forms.ToolStripMenuItem
+
+End Class
+End Namespace

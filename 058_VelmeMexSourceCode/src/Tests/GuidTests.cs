@@ -1,0 +1,87 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Text;
+using Ude;
+using Microsoft.VisualStudio.TestTools.UnitTesting;
+using VelmeMex.TSystem;
+
+namespace VelmeMex.SourceCode.Tests
+{
+    [TestClass]
+    public class GuidTests
+    {
+        [TestMethod, Ignore]
+        public void FindDuplicateGuidsInFile()
+        {
+            // Ignored by default because it needs this local file; the duplicates are collected
+            // only for inspection in the debugger.
+            var pathToFind = @"C:\develop\net\Code\Common\Energy\Tests\Projects\85. Κτήριο Α - Δοκιμαστικό έργο - duplicate guids.enerproj";
+            var allGuidsInFile = ResourceFile.ReadAllGuidsIn(pathToFind).ToList();
+            // An identifier occurring more than once is listed a single time.
+            var duplicateGuids = allGuidsInFile
+                .GroupBy(g => g)
+                .Where(g => g.Count() > 1)
+                .Select(g => g.Key)
+                .ToList();
+        }
+
+        [TestMethod, Ignore]
+        public void FixDuplicateGuidsInFile()
+        {
+            #region GUID Fix
+            {
+                var originalFilePath = @"C:\temp\ΔΟΚΙΜΑΣΤΙΚΟΣ ΠΕΛΑΤΗΣ.enerproj";
+                var repairedFilePath = @"C:\temp\ΔΟΚΙΜΑΣΤΙΚΟΣ ΠΕΛΑΤΗΣ_fixed.enerproj";
+                var allGuidsInFile = ResourceFile.ReadAllGuidsIn(originalFilePath).ToList();
+                var duplicateGuids = allGuidsInFile
+                    .GroupBy(g => g)
+                    .Where(g => g.Count() > 1)
+                    .Select(g => g.Key)
+                    .ToList();
+
+                // read all lines in file and replace each duplicate GUID with a new one
+                var allLines = File.ReadAllLines(originalFilePath);
+                StringBuilder sb = new StringBuilder();
+                foreach (var line in allLines)
+                {
+                    var newLine = line;
+                    foreach (var dup in duplicateGuids)
+                    {
+                        // Each occurrence is replaced by its own new identifier, so references
+                        // that pointed to one duplicate no longer match each other.
+                        if (newLine.Contains(dup))
+                            newLine = newLine.Replace(dup, Guid.NewGuid().ToString());
+                    }
+                    // AppendLine uses the platform newline, so the copy may differ from the source
+                    // in line endings as well as identifiers.
+                    sb.AppendLine(newLine);
+                }
+                var newContent = sb.ToString();
+                // The repaired copy is written beside the original, which stays untouched; an
+                // existing copy is overwritten.
+                File.WriteAllText(repairedFilePath, newContent);
+            }
+            #endregion
+        }
+
+        [TestMethod, Ignore]
+        public void FindDuplicateGuidsInFile_WithReferences()
+        {
+            var pathToFind = @"C:\develop\net\Code\Common\Energy\Tests\Projects\85. Κτήριο Α - Δοκιμαστικό έργο - duplicate guids.enerproj";
+
+            var allLines = File.ReadAllLines(pathToFind);
+
+            // Identifiers are taken line by line, so one spanning a line break is not found.
+            var allGuidsInFile = allLines
+                .SelectMany(l => l.ExtractGuids())
+                .ToList();
+
+            var duplicateGuids = allGuidsInFile
+                .GroupBy(g => g)
+                .Where(g => g.Count() > 1)
+                .Select(g => g.Key)
+                .ToList();
+        }
+    }
+}

@@ -1,0 +1,33 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+
+
+namespace VelmeMex.TSystem.IO
+{
+    /// <summary>
+    /// A file that gets deleted when the object is Disposed
+    /// </summary>
+    [DebuggerDisplay("{Path}")]
+    public class TempFile: IDisposable
+    {
+        public readonly string Path;
+
+        public TempFile(string extension)
+        {
+            extension = extension.Replace(".", ""); //remove dot
+            Path = System.IO.Path.GetTempFileName().Replace(".tmp", "." + extension);
+        }
+
+        public void Dispose()
+        {
+            System.IO.File.Delete(Path);
+        }
+
+        public override string ToString()
+        {
+            return Path;
+        }
+
+    }
+}

@@ -1,0 +1,74 @@
+Namespace UI
+Partial Class pnlLocation
+	Inherits System.Windows.Forms.UserControl
+
+	Friend WithEvents checkSUMMER_DESIGN_DEFINED_FLAG As System.Windows.Forms.CheckBox
+    Friend WithEvents groupWinterDesignConditions5PcntInC As System.Windows.Forms.GroupBox
+    Friend WithEvents labelSymbolWB5_2 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_5_PERCENT_Twb As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolDB5_2 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_5_PERCENT_Tdb As System.Windows.Forms.NumericUpDown
+    Friend WithEvents groupWinterDesignConditions2p5PcntInC As System.Windows.Forms.GroupBox
+    Friend WithEvents labelSymbolWB2p5 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_2_PERCENT_Twb As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolDB2p5 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_2_PERCENT_Tdb As System.Windows.Forms.NumericUpDown
+    Friend WithEvents groupWinterDesignConditions1PcntInC As System.Windows.Forms.GroupBox
+    Friend WithEvents labelSymbolMCWBSD3 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_1_PERCENT_MCwb_SD As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolMCWBSD2_1 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_1_PERCENT_MCwb_MT As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolWB1_2 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_1_PERCENT_Twb As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolMCWBSD1 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_1_PERCENT_MCdb_SD As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolMCWBMT1_2 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_1_PERCENT_MCdb_MT As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolDB1_2 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_1_PERCENT_Tdb As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelMeanDailyRange2 As System.Windows.Forms.Label
+    Friend WithEvents textWINTER_DESIGN_DAILY_RANGE As System.Windows.Forms.NumericUpDown
+    Friend WithEvents checkWINTER_DESIGN_DEFINED_FLAG As System.Windows.Forms.CheckBox
+    Friend WithEvents DBGridMeanRadiationPerMonth As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents checkMONTHLY_RATIATIONS_DEFINED_FLAG As System.Windows.Forms.CheckBox
+    Friend WithEvents checkMONTH_MEAN_TEMPERATURES_DEFINED_FLAG As System.Windows.Forms.CheckBox
+    Public WithEvents tbcCity As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents SplitTabWeatherFile As System.Windows.Forms.SplitContainer
+    Friend WithEvents DBGridExternalAir As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents checkWEATHER_FILE_DEFINED_FLAG As System.Windows.Forms.CheckBox
+    Friend WithEvents SplitTreeAndUltraGrids As System.Windows.Forms.SplitContainer
+    Friend WithEvents GridSHGF As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents GridTeAir As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents GridToAir As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents groupLocation As System.Windows.Forms.GroupBox
+    Friend WithEvents textEnglish2 As System.Windows.Forms.TextBox
+    Friend WithEvents textGreek2 As System.Windows.Forms.TextBox
+    Friend WithEvents groupPrefecture As System.Windows.Forms.GroupBox
+    Friend WithEvents textEnglish1 As System.Windows.Forms.TextBox
+    Friend WithEvents textGreek1 As System.Windows.Forms.TextBox
+    Friend WithEvents labelEnglish2 As System.Windows.Forms.Label
+    Friend WithEvents labelGreek2 As System.Windows.Forms.Label
+    Friend WithEvents labelEnglish1 As System.Windows.Forms.Label
+    Friend WithEvents labelGreek1 As System.Windows.Forms.Label
+    Friend WithEvents groupRegion As System.Windows.Forms.GroupBox
+    Friend WithEvents labelEnglish3 As System.Windows.Forms.Label
+    Friend WithEvents labelGreek3 As System.Windows.Forms.Label
+    Friend WithEvents textEnglish3 As System.Windows.Forms.TextBox
+    Friend WithEvents textGreek3 As System.Windows.Forms.TextBox
+    Friend WithEvents groupCountry As System.Windows.Forms.GroupBox
+    Friend WithEvents labelEnglish4 As System.Windows.Forms.Label
+    Friend WithEvents labelGreek4 As System.Windows.Forms.Label
+    Friend WithEvents textEnglish4 As System.Windows.Forms.TextBox
+    Friend WithEvents textGreek4 As System.Windows.Forms.TextBox
+    Friend WithEvents groupClimateZone As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButton5 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents groupLanguage As System.Windows.Forms.GroupBox
+    Friend WithEvents optBoth As System.Windows.Forms.RadioButton
+    Friend WithEvents optEnglish As System.Windows.Forms.RadioButton
+    Friend WithEvents optGreek As System.Windows.Forms.RadioButton
+End Class
+End Namespace
