@@ -4,7 +4,7 @@ Imports System.Security.Cryptography
 
 Public Class FileHashTable
     ''' <summary>
-    ''' Runs discovery, index load, merge and save in that order; the merge needs the path set built
+    ''' Runs discovery, index load, merge, hashing and save in that order; the merge needs the path set built
     ''' by the load. Returns Nothing when the folder is missing.
     ''' </summary>
     Public Shared Function From(rootDir As String, logger As Action(Of String, ConsoleColor?)) As FileHashTable
@@ -17,6 +17,7 @@ Public Class FileHashTable
         tables.DiscoverFiles(logger)
         tables.LoadEntries(logger)
         tables.UpdateEntries(logger)
+        tables.HashEntries(logger)
         tables.Save()
         Return tables
     End Function
@@ -67,6 +68,18 @@ Public Class FileHashTable
             count += 1
         Next
         logger($"Added {count} entries to the entries list", Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Hashes every entry that has no hash yet and whose file is still there, so duplicates can
+    ''' be found; entries already hashed keep their stored hash and date.
+    ''' </summary>
+    Private Sub HashEntries(logger As Action(Of String, ConsoleColor?))
+        Dim toHash = Entries.Where(Function(e) Not e.IsHashed AndAlso File.Exists(e.Path)).ToList()
+        logger($"Hashing {toHash.Count} entries...", Nothing)
+        For Each e In toHash
+            e.UpdateHash()
+        Next
     End Sub
 
     Private Sub New(directory As String)

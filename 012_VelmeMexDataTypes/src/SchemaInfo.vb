@@ -22,6 +22,14 @@ Public Class SchemaInfo
         ''' others count up from zero, with Text as 0 and URL as 11.
         ''' </summary>
         Undefined = 20
+        ''' <summary>
+        ''' An ordinary property, edited as text.
+        ''' </summary>
+        Normal = Text
+        ''' <summary>
+        ''' A value the user sets up, edited as a number.
+        ''' </summary>
+        Setup = NumericUpDown
     End Enum
 
     Private Shared SchemaInfos As New List(Of SchemaInfo)

@@ -204,7 +204,7 @@ Public Class Document
     ''' <summary>
     ''' If the document has no style of this type, the paragraph is created with a Nothing style.
     ''' </summary>
-    Public Function AddParagraph(Text As String, Optional StyleType As Style.StyleType = Style.StyleType.Plain) As Paragraph
+    Public Overloads Function AddParagraph(Text As String, Optional StyleType As Style.StyleType = Style.StyleType.Plain) As Paragraph
         Dim style = GetStyle(StyleType)
         Dim Paragraph As New Paragraph(Text, style, Documents.Style.HorizontalAlignments.Undefined)
 

@@ -47,6 +47,11 @@ Public Class PDFConverter
         Cover
         Toc
         HeaderFooterStamper
+        ' The names callers use for the main pass.
+        [Default] = Document
+        Normal = Document
+        vPDF = Document
+        Create = Document
     End Enum
 
     Sub New(Optional watermark As String = "", Optional mode As Modes = Modes.Document, Optional pdfAType As PdfAType = PdfAType.NonPdfA)
@@ -87,6 +92,13 @@ Public Class PDFConverter
         End Try
 
         Return filePath
+    End Function
+
+    ''' <summary>
+    ''' The name callers use for Write.
+    ''' </summary>
+    Public Function WritePdf(document As Document, Optional filePath As String = "") As String
+        Return Write(document, filePath)
     End Function
 
     Private Sub ResetSectionPageNumbers()
@@ -666,10 +678,10 @@ Public Class PDFConverter
         ElseIf image.URL.ToLowerInvariant.EndsWith("png") Then
             If System.IO.File.Exists(image.URL) = False Then Return Nothing
             imageData = ImageDataFactory.CreatePng(New Uri(image.URL))
-        ElseIf image.Bmp IsNot Nothing Then
+        ElseIf image.bg IsNot Nothing Then
             Dim bytes() As Byte
             Using ms = New System.IO.MemoryStream
-                image.Bmp.Save(ms, ImageFormat.Png)
+                image.bg.Save(ms, ImageFormat.Png)
                 bytes = ms.ToArray
             End Using
             imageData = ImageDataFactory.Create(bytes)

@@ -3,6 +3,7 @@
 ''' </summary>
 Public Enum PdfAType
     NonPdfA = 0
+    None = NonPdfA
     PdfA1B = 1
     PdfA2A = 2
     PdfA2B = 3

@@ -21,7 +21,7 @@ Public Class RTFConverter
     Public Shared Sub ProduceAndShow(document As Document, Optional filename As String = "")
         Dim Converter As New RTFConverter(False)
 
-        If String.IsNullOrWhiteSpace(filename) Then filename = IO.Path.GetTempFileName.Replace(".tmp", ".rtf")
+        If String.IsNullOrWhiteSpace(filename) Then filename = System.IO.Path.GetTempFileName.Replace(".tmp", ".rtf")
 
         filename = Converter.Write(document, filename)
 
@@ -45,6 +45,13 @@ Public Class RTFConverter
             s = String.Empty
         End Try
         Return s
+    End Function
+
+    ''' <summary>
+    ''' The name callers use for Write.
+    ''' </summary>
+    Public Function WriteRTF(document As Document, Optional filepath As String = "") As String
+        Return Write(document, filepath)
     End Function
     Private _Document As Document
 
@@ -789,7 +796,7 @@ Public Class RTFConverter
         Dim ms As New MemoryStream()
 
         Dim im As System.Drawing.Image = m.bg
-        If im Is Nothing AndAlso Not m.URL.Trim = "" AndAlso IO.File.Exists(m.URL.Trim) Then
+        If im Is Nothing AndAlso Not m.URL.Trim = "" AndAlso System.IO.File.Exists(m.URL.Trim) Then
             im = Drawing.Image.FromFile(m.URL)
         End If
 

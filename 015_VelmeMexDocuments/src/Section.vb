@@ -487,7 +487,7 @@ Public Class Section
             Dim bookmarks As IEnumerable(Of Bookmark) = Me.Content.Elements.OfType(Of Bookmark)()
             Dim nonBookmarkElements As IEnumerable(Of Element) = Me.Content.Elements.Except(bookmarks)
             Dim elementTypes As List(Of Type) = (From e As Element In nonBookmarkElements
-                                                 Select e.GetType()).Distinct().ToList()
+                                                 Select t = e.GetType()).Distinct().ToList()
             Return ((elementTypes.Count = 1 AndAlso elementTypes.First Is GetType(PDFPage)))
         End Get
     End Property

@@ -492,6 +492,8 @@ Public Class PolygonDetector
         End Function
 
         Public Sub CopyTo(array() As T, arrayIndex As Integer) Implements ICollection(Of T).CopyTo
+            ' Copies in insertion order, the order enumeration follows.
+            _list.CopyTo(array, arrayIndex)
         End Sub
 
         Public ReadOnly Property Count As Integer Implements ICollection(Of T).Count

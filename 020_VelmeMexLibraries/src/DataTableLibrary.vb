@@ -60,7 +60,7 @@ Public MustInherit Class DataTableLibrary
             Dim s As String = ""
             Select Case type
                 Case LibraryType.VelmeMex
-                    s = Application.Current.Folders.StartupPath("libraries\" & file)
+                    s = Application.Current.Folders.StartupPath(IO.Path.Combine("libraries", file))
                 Case LibraryType.User
                     s = Application.Current.Folders.UserLibrariesFolder(file)
             End Select

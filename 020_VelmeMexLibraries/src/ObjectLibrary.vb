@@ -100,7 +100,7 @@ Partial Public MustInherit Class ObjectLibrary
                 Case LibraryType.User
                     If UnitTestsUtil.InUnitTests Then
                         Dim currentWorkingDrectory As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
-                        libFolder = Path.Combine(currentWorkingDrectory, "tests\userlibraries")
+                        libFolder = Path.Combine(currentWorkingDrectory, "tests", "userlibraries")
                     Else
                         libFolder = Folders.GetAppDataRootVelmeMexFolder("Libraries")
                     End If
@@ -209,7 +209,7 @@ Partial Public MustInherit Class ObjectLibrary
                 ' backups in the same second keep only the last.
                 fileName = Date.Now.ToString("yyyy-MM-dd_HH-mm-ss") & "___" & fileName
             End If
-            Dim backupFile As String = Application.Current.Folders.GetAppDataFolder("Backup\" & fileName)
+            Dim backupFile As String = Application.Current.Folders.GetAppDataFolder(Path.Combine("Backup", fileName))
 
             File.Copy(libFile, backupFile, True)
 

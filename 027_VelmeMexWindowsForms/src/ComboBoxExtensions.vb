@@ -15,7 +15,7 @@ Public Module ComboBoxExtensions
     ''' <param name="textSelector">A delegate to retrieve a String for any value T. Example: Function(v) v.ToString()</param>
     ''' <returns>The list of enum T entries as ComboBoxItem's.</returns>
     <Extension()>
-    Public Function LoadFromEnum(Of T)(comboBox As ComboBox, textSelector As Func(Of T, String)) As IEnumerable(Of ComboBoxItem)
+    Public Function LoadFromEnum(Of T)(comboBox As System.Windows.Forms.ComboBox, textSelector As Func(Of T, String)) As IEnumerable(Of ComboBoxItem)
         ' Clearing first means a repeated call replaces the list instead of appending to it.
         comboBox.Items.Clear()
         Dim entries = Enumeration.GetAllEnumValues(Of T)()
@@ -34,7 +34,7 @@ Public Module ComboBoxExtensions
     ''' <param name="texts">A Dictionary that associates a text with each possible enum value T. See GetEnumTextsViaResourceManager() for more info on how to create such a Dictionary smartly.</param>
     ''' <returns>The list of enum T entries as ComboBoxItem's.</returns>
     <Extension()>
-    Public Function LoadFromEnum(Of T)(comboBox As ComboBox, texts As Dictionary(Of String, String)) As IEnumerable(Of ComboBoxItem)
+    Public Function LoadFromEnum(Of T)(comboBox As System.Windows.Forms.ComboBox, texts As Dictionary(Of String, String)) As IEnumerable(Of ComboBoxItem)
         comboBox.Items.Clear()
         Dim entries = Enumeration.GetAllEnumValues(Of T)()
         Dim v = entries.Select(Function(i)

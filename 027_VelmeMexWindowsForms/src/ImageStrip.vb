@@ -12,7 +12,7 @@ Public Class ImageStrip
 
     Private _PictureBoxes As New List(Of PictureBox)
     Private _ActivePictureBox As PictureBox
-    Private _Tooltips As New Dictionary(Of PictureBox, ToolTip)
+    Private _Tooltips As New Dictionary(Of PictureBox, System.Windows.Forms.ToolTip)
     Private _LayoutStyle As LayoutStyles
 
     Public Sub New(
@@ -107,7 +107,7 @@ Public Class ImageStrip
                 AddHandler NewPicBox.Click, AddressOf picBox_click
                 _PictureBoxes.Add(NewPicBox)
                 Me.Controls.Add(NewPicBox)
-                Me._Tooltips.Add(NewPicBox, New ToolTip)
+                Me._Tooltips.Add(NewPicBox, New System.Windows.Forms.ToolTip)
             End If
             _PictureBoxes(index).Image = img
             ' The first image's box becomes active; if it already was, the setter returns
@@ -186,9 +186,9 @@ Public Class ImageStrip
                                      Optional ByVal InitialDelay As Integer = 1000,
                                      Optional ByVal ReshowDelay As Integer = 500,
                                      Optional ByVal Active As Boolean = True,
-                                     Optional ByVal ShowAlways As Boolean = True) As ToolTip
+                                     Optional ByVal ShowAlways As Boolean = True) As System.Windows.Forms.ToolTip
 
-        Dim t As New ToolTip
+        Dim t As New System.Windows.Forms.ToolTip
         t.AutoPopDelay = AutoPopDelay
         t.InitialDelay = InitialDelay
         t.ReshowDelay = ReshowDelay
@@ -214,7 +214,7 @@ Public Class ImageStrip
     End Sub
 
     Public Sub ClearTooltips()
-        For Each kvp As KeyValuePair(Of PictureBox, ToolTip) In Me._Tooltips
+        For Each kvp As KeyValuePair(Of PictureBox, System.Windows.Forms.ToolTip) In Me._Tooltips
             kvp.Value.RemoveAll()
             kvp.Value.Active = False
         Next

@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' per concrete panel type.
 ''' </summary>
 Public MustInherit Class LazyTreeView
-    Inherits TreeView
+    Inherits System.Windows.Forms.TreeView
 
     ''' <summary>
     ''' At most one panel per type may be added. SingleOrDefault throws if two panels share a type.

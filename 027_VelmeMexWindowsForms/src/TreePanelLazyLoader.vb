@@ -7,11 +7,11 @@ Imports System.Windows.Forms
 Public MustInherit Class TreePanelLazyLoader
 
     Protected panels As New List(Of UserControl)
-    Protected treeView As TreeView
+    Protected treeView As System.Windows.Forms.TreeView
 
     MustOverride Sub Load()
 
-    Sub New(treeViewControl As TreeView)
+    Sub New(treeViewControl As System.Windows.Forms.TreeView)
         Me.treeView = treeViewControl
         Global.VelmeMex.WindowsForms.Treeview.SetTreeViewTheme(treeViewControl)
     End Sub

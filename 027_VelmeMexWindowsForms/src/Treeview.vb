@@ -976,7 +976,7 @@ Public Class Treeview
     End Function
 
     Private Shared Function GetNodeTextualRepresentationI(node As TreeNode, Optional nameGetter As Func(Of TreeNode, String) = Nothing) As String
-        Dim result As String = GetIndentString(node) & If(nameGetter Is Nothing, node.Text, nameGetter(node)) & Environment.NewLine
+        Dim result As String = GetIndentString(node) & If(nameGetter Is Nothing, node.Text, nameGetter(node)) & vbCrLf
         For Each n As TreeNode In node.Nodes
             result += GetNodeTextualRepresentationI(n, nameGetter)
         Next
@@ -1057,7 +1057,11 @@ Public Class Treeview
 
     Public Shared Sub SetTreeViewTheme(treeView As System.Windows.Forms.TreeView)
         ' Reading Handle creates the window handle if it does not exist yet.
-        SetWindowTheme(treeView.Handle, "explorer", Nothing)
+        Try
+            SetWindowTheme(treeView.Handle, "explorer", Nothing)
+        Catch ex As DllNotFoundException
+            ' Without uxtheme (Mono) the tree keeps the standard look; the settings below still apply.
+        End Try
         treeView.ShowLines = False
         treeView.HideSelection = False
         treeView.HotTracking = True

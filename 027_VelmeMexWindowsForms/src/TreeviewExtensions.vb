@@ -6,7 +6,7 @@ Imports VelmeMex.TSystem
 Public Module TreeviewExtensions
 
     <Extension()>
-    Public Function GetTextualRepresentation(tree As TreeView, Optional nameGetter As Func(Of TreeNode, String) = Nothing) As String
+    Public Function GetTextualRepresentation(tree As System.Windows.Forms.TreeView, Optional nameGetter As Func(Of TreeNode, String) = Nothing) As String
         Return Treeview.GetTextualRepresentation(tree, nameGetter)
     End Function
 
@@ -16,18 +16,18 @@ Public Module TreeviewExtensions
     End Function
 
     <Extension()>
-    Public Function GetAllCheckedNodes(tree As TreeView) As IEnumerable(Of TreeNode)
+    Public Function GetAllCheckedNodes(tree As System.Windows.Forms.TreeView) As IEnumerable(Of TreeNode)
         Return Treeview.GetAllCheckedNodes(tree)
     End Function
 
     <Extension()>
-    Public Function FlattenNodes(tree As TreeView) As IEnumerable(Of TreeNode)
+    Public Function FlattenNodes(tree As System.Windows.Forms.TreeView) As IEnumerable(Of TreeNode)
         Return Treeview.GetAllNodesFlattened(tree)
     End Function
 
 
     <Extension()>
-    Public Function AddNode(tree As TreeView, name As String, text As String, imageKey As String, Optional tag As Object = Nothing) As TreeNode
+    Public Function AddNode(tree As System.Windows.Forms.TreeView, name As String, text As String, imageKey As String, Optional tag As Object = Nothing) As TreeNode
         Dim node = Treeview.GetTreeNode(name, text, imageKey, tag)
         ' When called from a background thread, the add runs on the UI thread. Invoke blocks, so
         ' the returned node is already in the tree.
@@ -41,7 +41,7 @@ Public Module TreeviewExtensions
 
 
     <Extension()>
-    Public Function WithNode(tree As TreeView, name As String, text As String, imageKey As String, Optional tag As Object = Nothing) As TreeView
+    Public Function WithNode(tree As System.Windows.Forms.TreeView, name As String, text As String, imageKey As String, Optional tag As Object = Nothing) As System.Windows.Forms.TreeView
         ' There is no thread marshalling here, so call it on the UI thread. It returns the tree so
         ' calls can be chained.
         Dim node = Treeview.GetTreeNode(name, text, imageKey, tag)

@@ -14,13 +14,13 @@ Public Class TreeviewState
     Public SelectedNodeName As String
     Public TimeStamp As DateTime
 
-    Public Shared Sub ReloadKeepState(treeview As TreeView, reloadAction As Action)
+    Public Shared Sub ReloadKeepState(treeview As System.Windows.Forms.TreeView, reloadAction As Action)
         Dim state = TreeviewState.GetFrom(treeview)
         reloadAction.Invoke()
         state.SetTo(treeview)
     End Sub
 
-    Public Shared Function GetFrom(treeview As TreeView) As TreeviewState
+    Public Shared Function GetFrom(treeview As System.Windows.Forms.TreeView) As TreeviewState
 
         Dim allNodes = Global.VelmeMex.WindowsForms.Treeview.GetAllNodesFlattened(treeview)
 
@@ -34,7 +34,7 @@ Public Class TreeviewState
 
     End Function
 
-    Public Sub SetTo(treeview As TreeView)
+    Public Sub SetTo(treeview As System.Windows.Forms.TreeView)
 
         Dim allNodes = Global.VelmeMex.WindowsForms.Treeview.GetAllNodesFlattened(treeview)
 

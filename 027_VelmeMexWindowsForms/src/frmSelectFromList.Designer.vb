@@ -169,7 +169,7 @@ Partial Class frmSelectFromList
 
     End Sub
     Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
-    Public WithEvents Tree As TreeView
+    Public WithEvents Tree As System.Windows.Forms.TreeView
     Public WithEvents btnOK As Button
     Public WithEvents btnCancel As Button
     Friend WithEvents splitTree As SplitContainer

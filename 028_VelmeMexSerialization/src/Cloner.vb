@@ -40,7 +40,7 @@ Public Class Cloner
     ' Works line by line on Environment.NewLine breaks. Blank lines are dropped, and every line is
     ' rejoined with a trailing newline.
     Dim ser() = serialized.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
-    Dim clonedSerialized As New Text.StringBuilder
+    Dim clonedSerialized As New System.Text.StringBuilder
     Dim replacedLines = ser.Select(Function(l) GetReplaced(l)).ToList
     replacedLines.ForEach(Sub(l) clonedSerialized.AppendLine(l))
 

@@ -486,7 +486,7 @@ Public Class OldXMLSerializer
     ''' reports NotFound. obj may be partly filled.
     ''' </summary>
     Public Sub LoadSettingsFile(filename As String, obj As ISerializable, contentsDescription As String)
-        If Not IO.File.Exists(filename) Then
+        If Not System.IO.File.Exists(filename) Then
             LoadSettingsResult.results.Add(LoadSettingsResult.NotFound(filename))
         Else
             Try
@@ -494,14 +494,14 @@ Public Class OldXMLSerializer
                 LoadSettingsResult.results.Add(LoadSettingsResult.Ok(filename))
             Catch ex As Exception
                 Dim backupname = filename & "_backup_of_failed"
-                If IO.File.Exists(backupname) Then
-                    IO.File.Delete(backupname)
+                If System.IO.File.Exists(backupname) Then
+                    System.IO.File.Delete(backupname)
                 End If
                 ' The copy comes before the delete so the contents survive. If the copy
                 ' throws, the exception propagates and the original stays.
-                IO.File.Copy(filename, backupname)
+                System.IO.File.Copy(filename, backupname)
 
-                IO.File.Delete(filename)
+                System.IO.File.Delete(filename)
 
                 LoadSettingsResult.results.Add(LoadSettingsResult.FailedDeleted(filename, backupname, contentsDescription))
             End Try

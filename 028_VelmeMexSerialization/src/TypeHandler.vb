@@ -1,5 +1,5 @@
 Imports System.Xml
-Imports VelmeMex.DataTypes.ISerializable
+Imports VelmeMex.DataTypes
 Imports VelmeMex.Reflection
 Imports VelmeMex.TSystem.Collections
 
@@ -167,7 +167,7 @@ Friend Class TypeHandler
                                       Where a.GetName().Name.StartsWith("VelmeMex.")
                                       From t In a.GetTypes
                                       Where t.FullName.StartsWith("VelmeMex.")
-                                      Where GetType(DataTypes.ISerializable).IsAssignableFrom(t)).Distinct.ToList
+                                      Where GetType(DataTypes.ISerializable).IsAssignableFrom(t) Select t).Distinct.ToList
 
         'This is for TList<TType>
         Dim outerTypes As List(Of Type) = types.SelectMany(Function(t) t.GetNestedTypes.ToList).Distinct.ToList

@@ -41,7 +41,7 @@ Public Class AppSettings
         Private _Show3DPanMessage As New TBoolean(True)
         Private _Show3DRotateMessage As New TBoolean(True)
         Private _Show_RTFDoesNotSupportGraphicsMessage As New TBoolean(True)
-        Property guid As Guid
+        Property guid As Guid Implements ISerializable.guid
             Get
                 Return _guid
             End Get
@@ -108,7 +108,7 @@ Public Class AppSettings
     End Sub
 
 
-    Property guid As Guid
+    Property guid As Guid Implements ISerializable.guid
         Get
             Return _guid
         End Get

@@ -12,7 +12,7 @@ Public MustInherit Class Application
 
     Public MustOverride ReadOnly Property ProductUrl As String
     Public MustOverride ReadOnly Property MyDocumentsProjectsSubfolder As String
-    Public MustOverride ReadOnly Property ProjectSchemaVersion As Version
+    Public MustOverride ReadOnly Property ProjectSchemaVersion As System.Version
     ''' <summary>
     ''' The template project file, to create new projects.
     ''' </summary>
@@ -61,13 +61,14 @@ Public MustInherit Class Application
     ''' </summary>
     Sub Initialize()
         ' Ensures the app data folder exists before LoadFromDisk may write a new settings file.
-        If IO.Directory.Exists(Folders.GetAppDataFolder) = False Then IO.Directory.CreateDirectory(Folders.GetAppDataFolder)
+        If System.IO.Directory.Exists(Folders.GetAppDataFolder) = False Then System.IO.Directory.CreateDirectory(Folders.GetAppDataFolder)
         _settings = AppSettings.LoadFromDisk()
         ' Copied once; later changes to Settings.Language do not change Language, nor the reverse.
         _language = _settings.Language
 
         'In unit tests, the language is always the build language
         If VelmeMex.TSystem.UnitTestsUtil.InUnitTests Then _language = GetBuildLanguage()
+        SimpleLocalization.Language = _language
         AppSpecificInitialization()
     End Sub
     Overridable Sub AppSpecificInitialization()
@@ -113,6 +114,7 @@ Public MustInherit Class Application
         End Get
         Set(ByVal value As String)
             _language = value
+            SimpleLocalization.Language = value
         End Set
     End Property
     ReadOnly Property IsInGreekLanguage() As Boolean
@@ -158,7 +160,7 @@ Public MustInherit Class Application
         Process.Start(ProductHelpBaseUrl & helptopic)
     End Sub
 
-    Public Overridable ReadOnly Property Version As Version
+    Public Overridable ReadOnly Property Version As System.Version
         Get
             Return EntryAssembly.GetName.Version
         End Get
@@ -168,23 +170,23 @@ Public MustInherit Class Application
     ''' fallback takes the first loaded assembly exporting a type named like frmprojectmain, and
     ''' First throws if none does.
     ''' </summary>
-    Public Shared ReadOnly Property EntryAssembly As Reflection.Assembly
+    Public Shared ReadOnly Property EntryAssembly As System.Reflection.Assembly
         Get
-            If Reflection.Assembly.GetEntryAssembly IsNot Nothing Then Return Reflection.Assembly.GetEntryAssembly
-            Return AppDomain.CurrentDomain.GetAssemblies.First(Function(a As Reflection.Assembly) a.ExportedTypes.Any(Function(t As Type) t.Name.ToLowerInvariant.Contains("frmprojectmain")))
+            If System.Reflection.Assembly.GetEntryAssembly IsNot Nothing Then Return System.Reflection.Assembly.GetEntryAssembly
+            Return AppDomain.CurrentDomain.GetAssemblies.First(Function(a As System.Reflection.Assembly) a.ExportedTypes.Any(Function(t As Type) t.Name.ToLowerInvariant.Contains("frmprojectmain")))
         End Get
     End Property
     Public ReadOnly Property ExecutingFolder As String
         Get
             ' Falls back to this library's folder, which may differ from the assembly
             ' EntryAssembly falls back to.
-            If Reflection.Assembly.GetEntryAssembly IsNot Nothing Then Return IO.Path.GetDirectoryName( Reflection.Assembly.GetEntryAssembly.Location)
-            Return IO.Path.GetDirectoryName( Reflection.Assembly.GetExecutingAssembly.Location)
+            If System.Reflection.Assembly.GetEntryAssembly IsNot Nothing Then Return System.IO.Path.GetDirectoryName( System.Reflection.Assembly.GetEntryAssembly.Location)
+            Return System.IO.Path.GetDirectoryName( System.Reflection.Assembly.GetExecutingAssembly.Location)
         End Get
     End Property
 
     Function GetFile(subPath As String) As String
-        Return IO.Path.Combine(ExecutingFolder, subPath)
+        Return System.IO.Path.Combine(ExecutingFolder, subPath)
     End Function
 
     Public Overridable Function Action(act As String, argument As Object) As Object

@@ -1,16 +1,48 @@
-Imports System.Data.OleDb
+Imports ExcelDataReader
 
+''' <summary>
+''' Reads an Excel workbook. There is no OleDb ACE provider here, so the workbook is read by
+''' ExcelDataReader, the way the ACE provider reads it: the sheet Sheet1, its first row giving the
+''' column names (HDR=Yes).
+''' </summary>
 Public Class ExcelImporter
     Public Shared Function GetData(ExcelFile As String) As DataSet
-        Dim connOleDB = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & ExcelFile & ";Extended Properties=Excel 12.0;")
-        Dim adaOleDB = New OleDbDataAdapter("Select * From [Sheet1$]", connOleDB)
-
         Dim dsData = New DataSet()
 
         ' Only a sheet named Sheet1 is read; the result table is literally named "[Sheet1$]".
-        adaOleDB.Fill(dsData, "[Sheet1$]")
-        connOleDB.Close()
+        Using stream = File.Open(ExcelFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite),
+              reader As IExcelDataReader = ExcelReaderFactory.CreateReader(stream)
+            Do
+                If reader.Name = "Sheet1" Then
+                    dsData.Tables.Add(ReadSheet(reader, "[Sheet1$]"))
+                    Exit Do
+                End If
+            Loop While reader.NextResult()
+        End Using
+        If dsData.Tables.Count = 0 Then
+            Throw New InvalidOperationException($"The workbook {ExcelFile} has no sheet named Sheet1.")
+        End If
 
         Return dsData
+    End Function
+
+    ''' <summary>
+    ''' The first row names the columns (an empty name becomes F1, F2, ... by position); the other
+    ''' rows are the data.
+    ''' </summary>
+    Private Shared Function ReadSheet(reader As IExcelDataReader, tableName As String) As DataTable
+        Dim dt As New DataTable(tableName)
+        If Not reader.Read() Then Return dt
+        For i As Integer = 0 To reader.FieldCount - 1
+            Dim name As String = If(reader.GetValue(i)?.ToString(), "")
+            If name = "" OrElse dt.Columns.Contains(name) Then name = "F" & (i + 1)
+            dt.Columns.Add(name, GetType(Object))
+        Next
+        While reader.Read()
+            Dim values(reader.FieldCount - 1) As Object
+            reader.GetValues(values)
+            dt.Rows.Add(values.Take(dt.Columns.Count).Select(Function(v) If(v, DBNull.Value)).ToArray())
+        End While
+        Return dt
     End Function
 End Class

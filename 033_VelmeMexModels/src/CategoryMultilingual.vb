@@ -421,7 +421,7 @@ Public Class CategoryMultilingual
     End Property
     Public Function GetParentCategoriesMultilingualTopBottom(Optional IncludeMyself As Boolean = False) As List(Of CategoryMultilingual)
         Dim theList As New List(Of CategoryMultilingual)
-        For Each subCategory In GetParentCategoriesMultilingualTopBottom(IncludeMyself)
+        For Each subCategory In GetParentCategoriesTopBottom(IncludeMyself)
             theList.Add(subCategory)
         Next
         Return theList

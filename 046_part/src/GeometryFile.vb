@@ -21,7 +21,19 @@ Public Class GeometryFile
 
     End Sub
 
+    ''' <summary>
+    ''' Writes the geometry as a JSON object with the three arrays under their field names,
+    ''' numbers in invariant culture: {"FaceCoords":[x,y,z,...],"Indices":[...],"Colors":[r,g,b,...]}.
+    ''' The folder is created when missing, and an existing file is replaced.
+    ''' </summary>
     Public Sub Save(path As String)
+        Dim folder = IO.Path.GetDirectoryName(path)
+        If Not String.IsNullOrEmpty(folder) Then IO.Directory.CreateDirectory(folder)
+        Dim inv = Globalization.CultureInfo.InvariantCulture
+        Dim coords = String.Join(",", If(FaceCoords, New Double() {}).Select(Function(d) d.ToString("R", inv)))
+        Dim idx = String.Join(",", If(Indices, New Integer() {}).Select(Function(i) i.ToString(inv)))
+        Dim cols = String.Join(",", If(Colors, New Double() {}).Select(Function(d) d.ToString("R", inv)))
+        IO.File.WriteAllText(path, "{""FaceCoords"":[" & coords & "],""Indices"":[" & idx & "],""Colors"":[" & cols & "]}")
     End Sub
 
 End Class

@@ -37,7 +37,7 @@ Public Class Arc
 		' If the pass point is not inside the angle range, the arc runs the other way between the
 		' same end points.
 		If Not IsPointOnArcLine(passPoint) Then
-			Swap(Me.StartAngle, Me.EndAngle)
+			TSystem.Util.Swap(Me.StartAngle, Me.EndAngle)
 		End If
 		If Not IsPointOnArcLine(passPoint) Then
 			Throw New Exception("?")
@@ -301,10 +301,10 @@ Public Class Arc
 		Return pl.LineSegments
 	End Function
 	Sub DebugDraw(Optional Color As Color = Nothing, Optional LineWeight As VdConstLineWeight = VdConstLineWeight.vdLnWt000, Optional LineType As String = "SOLID", Optional MarkPoints As Boolean = False)
-		Debug.DebugDraw("arc", Me(Color, LineWeight, LineType, MarkPoints))
+		Debug.DebugDraw("arc", DebugString(Color, LineWeight, LineType, MarkPoints))
 	End Sub
 
-	Default Public ReadOnly Property DebugString(Optional Color As Color = Nothing, Optional LineWeight As VdConstLineWeight = VdConstLineWeight.vdLnWt000, Optional LineType As String = "SOLID", Optional MarkPoints As Boolean = False) As String
+	Public ReadOnly Property DebugString(Optional Color As Color = Nothing, Optional LineWeight As VdConstLineWeight = VdConstLineWeight.vdLnWt000, Optional LineType As String = "SOLID", Optional MarkPoints As Boolean = False) As String
 		Get
 			Dim s = $"arc {Me.Center.DebugString} {Me.Radius} {Me.StartAngle} {Me.EndAngle}"
 			If Color <> Nothing Then

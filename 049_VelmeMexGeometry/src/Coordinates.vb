@@ -842,10 +842,10 @@ Public Class Coordinates
     Public Shared Sub WriteGoolgeMapFile(Latitude As Double, Longitude As Double,
     ZoomFactor As Integer, PlaceName As String, Width As Integer, Height As Integer,
     MapHTMLFileName As String)
-        Dim MyFile As IO.StreamWriter
+        Dim MyFile As System.IO.StreamWriter
 
         ' CreateText replaces any existing file with this name.
-        MyFile = IO.File.CreateText(MapHTMLFileName)
+        MyFile = System.IO.File.CreateText(MapHTMLFileName)
         ' ToString follows the current culture, which may use a comma as the decimal separator.
         ' The URL needs a dot, so 37,98 becomes 37.98. A plain Double.ToString has no group
         ' separators, so only the decimal comma is affected.

@@ -66,7 +66,7 @@ Public Class Debug
         Dim p As New Polyline
         ' Joins the debug strings of the polyline's segments with "#".
         For Each vertex As VectorDraw.Geometry.Vertex In v.VertexList
-            p.Vertexes.Add(New Vertex(vertex.x, vertex.y, vertex.z, 0, eCS.WCS))
+            p.Vertexes.Add(New Vertex(vertex.x, vertex.y, vertex.z, 0))
         Next
         ' Flag 1 is read as closed; any other value gives an open polyline.
         If v.Flag = 1 Then p.IsClosed = True Else p.IsClosed = False
@@ -171,7 +171,7 @@ Public Class Debug
         p.Vertexes.Add(New Vertex(v.P2.x, v.P2.y, v.P2.z))
         p.Vertexes.Add(New Vertex(v.P3.x, v.P3.y, v.P3.z))
         p.IsClosed = True
-        Dim s As String = p(c, 0)
+        Dim s As String = p.DebugString(c, 0)
 
         'Write a file in the communication folder
         Dim fn As String = Path.Combine(CommunicationFolder, "polyline " & System.Guid.NewGuid.ToString)

@@ -7,6 +7,7 @@ Public Class Edge
     Inherits Line
     Implements DataTypes.ISerializable
     Public Sub New()
+        MyBase.New()
     End Sub
 
     ''' <summary>

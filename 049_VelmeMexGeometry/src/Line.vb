@@ -134,7 +134,7 @@ Public Class Line
     ''' <summary>
     ''' Every instance, copies included, gets a fresh Guid. Equality checks ignore it.
     ''' </summary>
-    Public Property guid As System.Guid = System.Guid.NewGuid()
+    Public Property guid As System.Guid = System.Guid.NewGuid() Implements ISerializable.guid
 
     Private _LengthSchema As SchemaInfo
     ''' <summary>
@@ -761,7 +761,7 @@ Public Class Line
     Default Public ReadOnly Property TreeNodeLabel(Name As String) As String
         Get
             ' The default property lets l("Wall") give "Wall from … to …".
-            Return String.Format("{0} from {1} to {2}", Name, FromPoint("point"), ToPoint("point"))
+            Return String.Format("{0} from {1} to {2}", Name, FromPoint.TreeNodeLabel("point"), ToPoint.TreeNodeLabel("point"))
         End Get
     End Property
 
@@ -1554,7 +1554,7 @@ Public Class Line
 
     End Function
 
-    Public Function ToVdline(d As VectorDraw.Professional.vdObjects.vdDocument, Optional color As Color = Nothing, Optional lineweight As VdConstLineWeight = VdConstLineWeight.LW_0, Optional penWidth As Double? = Nothing, Optional lineType As String = "", Optional lineTypeScale As Double? = Nothing) As vdLine
+    Public Function ToVdline(Optional d As VectorDraw.Professional.vdObjects.vdDocument = Nothing, Optional color As Color = Nothing, Optional lineweight As VdConstLineWeight = VdConstLineWeight.LW_0, Optional penWidth As Double? = Nothing, Optional lineType As String = "", Optional lineTypeScale As Double? = Nothing) As vdLine
         Dim lineFigure As New vdLine
         If d IsNot Nothing Then : lineFigure.SetUnRegisterDocument(d)
         End If

@@ -21,7 +21,7 @@ Public Class Point
     Protected _Y As New TDouble(0, , "N3", Decimal.MinValue, Decimal.MaxValue, 0.01, , , , , , True, )
     Protected _Z As New TDouble(0, , "N3", Decimal.MinValue, Decimal.MaxValue, 0.01, , , , , , True, )
     Protected _Unit As New TInteger(801, , , Decimal.MinValue, Decimal.MaxValue, 1, , , , , , )
-    Public Property ViewUnit As Integer = 801
+    Public Property ViewUnit As Integer = 801 Implements IHasUnit.ViewUnit
     Public cTag As String = ""
 
     Public Sub New()
@@ -200,7 +200,7 @@ Public Class Point
         Return New Point(Me.X + xplus, Me.Y + yplus, Me.Z)
     End Function
 
-    Public Property guid() As Guid
+    Public Property guid() As Guid Implements ISerializable.guid
         Get
             Return _guid
         End Get
@@ -2029,7 +2029,7 @@ Public Class Point
     ''' Gets a string containing the coordinates of this point, invariant of the culture's decimal separator.
     ''' </summary>
     ''' <returns></returns>
-    Public Function Serialize() As String Implements ISerializable.Serialize
+    Public Function Serialize() As String
         ' The general format with the invariant culture gives no group separators, so
         ' Deserialize can split on commas.
         Dim s As String = X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Z.ToString(System.Globalization.CultureInfo.InvariantCulture)

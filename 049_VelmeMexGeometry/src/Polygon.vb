@@ -11,6 +11,7 @@ Public Class Polygon
     ''' Punkte als X- Y-Array der Punkte anlegen
     ''' </summary>
     Sub New(xPoints() As Integer, yPoints() As Integer, NumberOfPoints As Integer)
+        MyBase.New()
         ' Only the first NumberOfPoints entries of each array are read. Zero gives a polygon with
         ' no vertices.
         For i As Integer = 0 To NumberOfPoints - 1

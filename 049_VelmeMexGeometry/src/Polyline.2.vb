@@ -446,8 +446,8 @@ Partial Public Class Polyline
 
     Public Sub DebugDraw(Optional ByVal color As Color = Nothing, Optional lineWeight As VdConstLineWeight = CType(0, VdConstLineWeight))
         ' Color.Empty means no color was given, so a cycling color is used to tell drawings apart.
-        If color = Nothing Then color = Debug.CycledColor
-        Debug.DebugDraw("polyline", Me.DebugString(color, lineWeight))
+        If color = Nothing Then color = Geometry.Debug.CycledColor
+        Geometry.Debug.DebugDraw("polyline", Me.DebugString(color, lineWeight))
     End Sub
 
     Public Function IsClockwise() As Boolean

@@ -40,7 +40,7 @@ Partial Public Class Polyline
                     If TypeOf curve Is vdPolyline Then
                         ' Each piece has repeated vertices and near-collinear points (0.001)
                         ' removed and is forced closed, whatever flag the engine gave it.
-                        Dim np As New Polyline(curve)
+                        Dim np As New Polyline(DirectCast(curve, vdPolyline))
                         np.RemoveSamePoints()
                         np.RemoveSameLinePoints(0.001, False)
                         np.IsClosed = True
@@ -63,7 +63,7 @@ Partial Public Class Polyline
         Dim l As New List(Of Polyline)
         For Each curve As vdCurve In c
             If TypeOf curve Is vdPolyline Then
-                Dim np As New Polyline(curve)
+                Dim np As New Polyline(DirectCast(curve, vdPolyline))
                 l.Add(np)
             End If
         Next
@@ -135,13 +135,13 @@ Partial Public Class Polyline
                         SubtractionChangedMe = True
                         'handle the case where the result is only one shape
                         If c.Count = 1 Then
-                            Dim pl As Polyline = New Polyline(c.Item(0))
+                            Dim pl As Polyline = New Polyline(DirectCast(c.Item(0), vdPolyline))
                             ' A single result equal to Me means other removed nothing from it.
                             If pl = Me Then SubtractionChangedMe = False
                         End If
                         Dim l As New List(Of Polyline)
                         For Each curve As vdCurve In c
-                            If TypeOf curve Is vdPolyline Then l.Add(New Polyline(curve))
+                            If TypeOf curve Is vdPolyline Then l.Add(New Polyline(DirectCast(curve, vdPolyline)))
                         Next
                         Return l
                     End If
@@ -323,10 +323,10 @@ Partial Public Class Polyline
     End Function
     Function IsSelfIntersecting(Optional ByRef selfIntersectionPoints As IEnumerable(Of Point) = Nothing) As Boolean
         'Get the intersection points between the polyline and itself
-        Dim combs = Combination(Of Line).GetAllPossible(Me.LineSegments.ToArray, 2)
+        Dim combs = Me.LineSegments.ToDistinctCouples()
         Dim intersectionPoints As List(Of Point) = ( _
                                                 combs _
-                                                .Select(Function(c) c.Items.First.GetIntersection(c.Items.Last, True, Line.IntersectionType.NoExtend)) _
+                                                .Select(Function(c) c.Item1.GetIntersection(c.Item2, True, Line.IntersectionType.NoExtend)) _
                                                 .Where(Function(p) p IsNot Nothing).ToList _
                                                 )
         'Check if any is not an end point of a line segment

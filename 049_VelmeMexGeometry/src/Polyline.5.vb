@@ -272,7 +272,7 @@ Partial Public Class Polyline
                 If Not zls.Contains(z) Then zls.Add(z)
             Next
             Dim zList As New List(Of Double)
-            For Each z In zls
+            For Each z As Integer In zls
                 zList.Add(z / 100000)
             Next
             Return zList

@@ -9,7 +9,7 @@ Imports VectorDraw.Professional.vdFigures
 Partial Public Class Polyline
     Implements ISerializable
 #Region "---------------------------------------- == PROPERTIES"
-    Public ReadOnly Property ShortDescription As String Implements ISerializable.ShortDescription
+    Public ReadOnly Property ShortDescription As String
         Get
             ' An empty polyline gives "[]".
             Return $"[{String.Join(",", Me.Vertexes.Select(Function(v) v.ShortDescription))}]"
@@ -31,7 +31,7 @@ Partial Public Class Polyline
     Public ReadOnly Property TabulatedVertexes As String
         Get
             Return New TSystem.Text.Table(Of Vertex)(Me.Vertexes _
-                                                  , {"X", "Y", "Z"}).Stringify(Nothing)
+                                                  , {"X", "Y", "Z"}).ToString()
         End Get
     End Property
 #End Region
@@ -416,7 +416,7 @@ Partial Public Class Polyline
     Public Function GetDisplaced3d(vector As Line) As Polyline
         ' == RETURNS POLYLINE DISPLACED BY VECTOR (X AND Y DISPLACEMENT TAKEN FROM THE FIRST TWO VECTOR POINTS
         ' == AND FINALLY PUTTING A CONSTANT DISPLACEMENT AGGIUNTO ON Z
-        Return New Polyline(Me.IsClosed, Me.Points.Select(Function(p) p.Displace(vector)).ToArray)
+        Return New Polyline(Me.IsClosed, Me.Points.Select(Function(p) p.GetDisplaced(vector)).ToArray)
     End Function
 #End Region
 

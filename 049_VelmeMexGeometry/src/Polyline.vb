@@ -9,7 +9,7 @@ Partial Public Class Polyline
 #Region "Members Vertexes, IsClosed, Guid, Z, Tag, Constructors, geometral properties, OffsetSimpleInside"
     Public Tag As Object
 
-    Public Property guid As System.Guid = System.Guid.NewGuid()
+    Public Property guid As System.Guid = System.Guid.NewGuid() Implements ISerializable.guid
     Protected _Vertexes As New VelmeMex.DataTypes.TList(Of Vertex)
     Private _IsClosed As New VelmeMex.DataTypes.TBoolean(False, True, "", "", "", VelmeMex.DataTypes.SchemaInfo.PropType.Boolean, "YesNo", "")
     Public ReadOnly Property Vertexes As IList(Of Geometry.Vertex)

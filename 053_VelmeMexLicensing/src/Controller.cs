@@ -24,6 +24,7 @@ namespace VelmeMex.Licensing
         internal static Controller Instance { get; private set; }
         internal abstract License LoadLicense(File file);        
         static UserPromptDelegate UserPromptI;
+        internal static string GetString(string key, params string[] values) => License.GetString(key, values);
         /// <summary>
         /// The application name is put in front of every caption. Calling this before
         /// Initialize(...) has set the delegate throws.

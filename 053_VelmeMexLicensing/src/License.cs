@@ -8,6 +8,7 @@ using System.Net.Http;
 using VelmeMex.Licensing.Null;
 using VelmeMex.Licensing.Requests;
 using VelmeMex.Licensing.Activation;
+using Activator = VelmeMex.Licensing.Activation.Activator;
 
 namespace VelmeMex.Licensing
 {
@@ -49,14 +50,14 @@ namespace VelmeMex.Licensing
         /// the licence load. The UI callback must be stored before UpdateLicenseDetailsInUi(), and
         /// Start() runs last.
         /// </summary>
-        public static void Initialize(string language, string application, long packageId,UserPromptDelegate userPrompt, Action<License> updateDetails,HttpClient overrideHttpClient = null,string overrideMotherboardId=null,DateTime? overrideDateNow=null,int heartbeatIntervalMs = 5000)
+        public static void Initialize(string language, string application, long packageId,UserPromptDelegate userPrompt, Action<License> updateDetails,HttpClient clientMock = null,string overrideMotherboardId=null,DateTime? lastDateVerification=null,int heartBeatInterval = 5000,int httpTimeout = 3000,string publicKey = null)
         {
             Language = language;
             localizer = new Localizer(language, "LicenseManager");
-            Controller.dateNow = overrideDateNow ?? DateTime.Now;
+            Controller.dateNow = lastDateVerification ?? DateTime.Now;
             File.Instance = File.GetFor(application);
 
-            Controller.Initialize(application, packageId, File.Instance,userPrompt,overrideHttpClient,overrideMotherboardId,overrideDateNow,heartbeatIntervalMs);
+            Controller.Initialize(application, packageId, File.Instance,userPrompt,clientMock ?? new HttpClient() { Timeout = TimeSpan.FromMilliseconds(httpTimeout) },overrideMotherboardId,lastDateVerification,heartBeatInterval);
             UpdateDetails = updateDetails;
             Instance = Controller.Instance.LoadLicense(File.Instance);
             // A licence for a different package is renewed without asking before the UI is
@@ -139,7 +140,7 @@ namespace VelmeMex.Licensing
                 return System.IO.File.ReadAllText(RevokedLicensesFile).Split(',').ToList();
             }
         }
-        private static string RevokedLicensesFile { get => System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), @"VelmeMex\rvl"); }
+        private static string RevokedLicensesFile { get => System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "VelmeMex", "rvl"); }
         /// <summary>
         /// Rewrites the file only when at least one new id was added. Duplicates in the input are
         /// added once.

@@ -5,6 +5,7 @@ using System.Threading.Tasks;
 using VelmeMex.Licensing.Net;
 using VelmeMex.Licensing.Local;
 using VelmeMex.Licensing.Activation;
+using Activator = VelmeMex.Licensing.Activation.Activator;
 
 namespace VelmeMex.Licensing
 {

@@ -243,6 +243,12 @@ namespace VelmeMex.TSystem
             return guids;
         }
 
+        /// <summary>
+        /// The first guid in the line, as ExtractGuids finds them, or an empty string when there is
+        /// none.
+        /// </summary>
+        public static string GetGuid(string line) => ExtractGuids(line).FirstOrDefault() ?? string.Empty;
+
         public static string[] ExtractAllGuidsFrom(string filename)
         {
             string[] guids = System.IO.File.ReadAllLines(filename)
@@ -504,7 +510,7 @@ namespace VelmeMex.TSystem
     /// </summary>
     public class NumberFormatProvider : IFormatProvider, ICustomFormatter
     {
-        public enum ReplaceOptions { ZeroValues, LessEqualThanZero, LessThanZero, AllValues };
+        public enum ReplaceOptions { ZeroValues, LessEqualThanZero, LessThanZero, AllValues, None };
 
         private ReplaceOptions _option;
         private string _stringForZeroValues = "";
@@ -610,15 +616,25 @@ namespace VelmeMex.TSystem
                 return new ShellExecuteResult() { ExitCode = 0 };
         }
     }
+}
+namespace VelmeMex.Applications
+{
     public class SimpleLocalization
     {
-        public static string L(string englishText, string greekText, string language) => Localize(englishText, greekText, language);
+        /// <summary>
+        /// The language L uses when it is given none; the running Application sets it to its own.
+        /// </summary>
+        public static string Language { get; set; } = "English";
+        public static string L(string englishText, string greekText, string language = null) => Localize(englishText, greekText, language ?? Language);
         /// <summary>
         /// The comparison ignores case, and any language other than "greek" falls back to English.
         /// A null language throws.
         /// </summary>
         public static string Localize(string englishText, string greekText, string language) => language.ToLowerInvariant() == "greek" ? greekText : englishText;
     }
+}
+namespace VelmeMex.TSystem
+{
     public static class StringBuilderExtensions
     {
         public static StringBuilder WithLine(this StringBuilder builder, string text)

@@ -3,7 +3,7 @@ using System.Linq;
 
 namespace VelmeMex.TSystem
 {
-  public class UnitTestsUtil
+  public partial class UnitTestsUtil
   {
     public static bool DebugDrawingWhenInUnitTests;
     public static Func<object> mockedValueGetter;

@@ -661,7 +661,7 @@ Public Class Grids
   End Sub
 
   Public Shared Function GetSelectedRows(g As UltraGrid) As System.Collections.Generic.List(Of DataRow)
-    Dim res As New Collections.Generic.List(Of DataRow)
+    Dim res As New System.Collections.Generic.List(Of DataRow)
     ' When no rows are selected, the active row is used instead. Every row's ListObject must be a
     ' DataRowView, otherwise the cast throws.
     If g.Selected.Rows.Count > 0 Then
@@ -1256,11 +1256,11 @@ Public Class Grids
     If f = "" Then
       ' A GUID in the file name keeps repeated exports from overwriting each other in the temp
       ' folder.
-      f = IO.Path.Combine(IO.Path.GetTempPath,
+      f = System.IO.Path.Combine(System.IO.Path.GetTempPath,
                           "velmemex_grid_export" & Guid.NewGuid.ToString & ".xlsx")
     End If
     ex.Export(DBGrid, f, Documents.Excel.WorkbookFormat.Excel2007)
-    If Not IO.File.Exists(f) Then Exit Sub
+    If Not System.IO.File.Exists(f) Then Exit Sub
     Try
       ' The file opens through its shell association. If that fails, its folder is opened with the
       ' file focused instead.
@@ -1274,7 +1274,7 @@ Public Class Grids
                                               Optional f As String = "")
     Dim ex As New UltraGridExcelExporter
     If f = "" Then
-      f = IO.Path.Combine(IO.Path.GetTempPath, "velmemex_grid_export" & Guid.NewGuid.ToString & ".xls")
+      f = System.IO.Path.Combine(System.IO.Path.GetTempPath, "velmemex_grid_export" & Guid.NewGuid.ToString & ".xls")
     End If
 
     ' Create a Workbook
@@ -1290,7 +1290,7 @@ Public Class Grids
     ' Save the excel file at the specified path.
     workbook.Save(f)
 
-    If Not IO.File.Exists(f) Then Exit Sub
+    If Not System.IO.File.Exists(f) Then Exit Sub
     Try
       Process.Start(f)
     Catch ex3 As Exception

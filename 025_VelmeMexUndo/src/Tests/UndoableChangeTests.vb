@@ -157,5 +157,29 @@ Namespace Tests
         Assert.AreEqual("Aluminum", car.Wheels)
     End Sub
 
+    ''' <summary>
+    ''' L10: adding to a list is undone and redone through the controller, and a new edit after an
+    ''' undo drops the undone command, so there is nothing left to redo.
+    ''' </summary>
+    <TestMethod()> Public Sub UndoRedoListEditsAndDropRedoBranch()
+        Dim undoController As New UndoController(String.Empty, String.Empty)
+        Dim wheels As New List(Of String)({"front"})
+        undoController.AddExecute(Command.AddToList("add wheel", "rear", wheels))
+        CollectionAssert.AreEqual({"front", "rear"}, wheels)
+
+        undoController.UndoLast()
+        CollectionAssert.AreEqual({"front"}, wheels)
+        Assert.IsTrue(undoController.CanRedo())
+
+        undoController.RedoLast()
+        CollectionAssert.AreEqual({"front", "rear"}, wheels)
+
+        undoController.UndoLast()
+        undoController.AddExecute(Command.RemoveFromList("remove wheel", "front", wheels))
+        Assert.AreEqual(0, wheels.Count)
+        Assert.IsFalse(undoController.CanRedo())
+        Assert.AreEqual(1, undoController.Commands.Count)
+    End Sub
+
 End Class
 End Namespace

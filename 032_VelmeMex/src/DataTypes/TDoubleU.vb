@@ -202,7 +202,7 @@ Namespace DataTypes
         ''' <summary>
         ''' Used for treeview node setting
         ''' </summary>
-        Public ReadOnly Property TreeNodeLabel(ByVal Name As String) As String Implements IHasUnit.TreeNodeLabel
+        Public ReadOnly Property TreeNodeLabel(ByVal Name As String) As String
             Get
                 Dim defaultUnit As String = String.Format("[{0}]", Units.UnitConverter.GetUnitDescription(Unit, False))
                 Dim viewUnitText As String = String.Format("[{0}]", Units.UnitConverter.GetUnitDescription(ViewUnit, False))
@@ -223,7 +223,7 @@ Namespace DataTypes
         ''' A new Guid is created for each instance, including instances that are later filled by
         ''' deserialization.
         ''' </summary>
-        Public Property guid As Guid = Guid.NewGuid
+        Public Property guid As Guid = Guid.NewGuid Implements ISerializable.guid
 
         Public Sub New()
             MyBase.new()

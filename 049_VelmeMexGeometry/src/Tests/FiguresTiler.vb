@@ -11,7 +11,7 @@ Imports System.Runtime.CompilerServices
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.ActionUtilities
 Imports VelmeMex.DataTypes
-Imports Orientation8Points = VelmeMex.Geometry.Coordinates.Orientation8Points
+Imports Orientation8Points = VelmeMex.Geometry.Orientation8Points
 
 Namespace Tests
 ''' <summary>
@@ -58,7 +58,7 @@ Public Class FiguresTiler
         For Each f In group
             sel.AddItem(f, True, vdSelection.AddItemCheck.Nochecking)
         Next
-        Return sel.GetBoundingBox
+        Return New Box(sel.GetBoundingBox)
     End Function
 
     Public Function ToDocument() As vdDocument

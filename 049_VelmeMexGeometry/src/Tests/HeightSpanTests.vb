@@ -26,7 +26,7 @@ Namespace Tests
 
         ' The overlap is 4.3..5; 5 - 4.3 is not exactly 0.7 in doubles, so the comparison needs a
         ' tolerance.
-        AssertDoublesEqual(ls3.Length, 0.7)
+        Util.AssertDoublesEqual(ls3.Length, 0.7)
     End Sub
 
     <TestMethod()> Public Sub Intersection2()

@@ -8,12 +8,12 @@ Public Class Orientations
     Sub TestOrientation8Points()
         ' Headings are in degrees. Values just either side of zero, including -1 and 359, must map
         ' to N, and 91 to E.
-        Assert.AreEqual(Coordinates.Orientation8Points.N, Coordinates.GetOrientation8Points(0))
-        Assert.AreEqual(Coordinates.Orientation8Points.N, Coordinates.GetOrientation8Points(1))
-        Assert.AreEqual(Coordinates.Orientation8Points.N, Coordinates.GetOrientation8Points(-1))
-        Assert.AreEqual(Coordinates.Orientation8Points.N, Coordinates.GetOrientation8Points(359))
-        Assert.AreEqual(Coordinates.Orientation8Points.N, Coordinates.GetOrientation8Points(358))
-        Assert.AreEqual(Coordinates.Orientation8Points.E, Coordinates.GetOrientation8Points(91))
+        Assert.AreEqual(Orientation8Points.N, Coordinates.GetOrientation8Points(0))
+        Assert.AreEqual(Orientation8Points.N, Coordinates.GetOrientation8Points(1))
+        Assert.AreEqual(Orientation8Points.N, Coordinates.GetOrientation8Points(-1))
+        Assert.AreEqual(Orientation8Points.N, Coordinates.GetOrientation8Points(359))
+        Assert.AreEqual(Orientation8Points.N, Coordinates.GetOrientation8Points(358))
+        Assert.AreEqual(Orientation8Points.E, Coordinates.GetOrientation8Points(91))
     End Sub
 
 End Class

@@ -21,7 +21,7 @@ Namespace Tests
 
             ' lV is the shared start of both lines, so it goes in the middle argument of
             ' FromThreePoints.
-            Dim laAngle = VelmeMex.Math.Angle.RToD(Math.Angle.FromThreePoints(lV0, lV, lV1), False)
+            Dim laAngle = Geometry.Angle.RToD(Geometry.Angle.FromThreePoints(lV0, lV, lV1), False)
             Dim lb = 1
         Next
     End Sub

@@ -32,7 +32,7 @@ namespace VelmeMex.Licensing.Requests
             foreach(var prop in typeof(ActivationResponse).GetProperties())
             {
                 if (fieldValues.ContainsKey(prop.Name)) 
-                    prop.SetValue(response,fieldValues[prop.Name]);
+                    prop.SetValue(response,prop.PropertyType.IsEnum ? Enum.ToObject(prop.PropertyType, fieldValues[prop.Name]) : fieldValues[prop.Name]);
             }
             return response;
         }

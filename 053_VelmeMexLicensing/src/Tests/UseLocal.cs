@@ -105,7 +105,7 @@ public class UseLocal
         // The licence was created with 123, but 1234 is passed here. The mismatch gives
         // DifferentPackageId, which shows no prompt and offers RenewLicense in place of
         // DeactivateLicense.
-        License.Initialize( "greek", "TestAppDesign", 1234, mb.UserPrompt, l => { }, null, null, DateTime.Now.AddDays( -9 ) );
+        License.Initialize( "greek", "TestAppDesign", 1234, mb.UserPrompt, l => { }, MockHttpClient.NoResponse(), null, DateTime.Now.AddDays( -9 ) );
         string s = "Η άδεια χρήσης χρειάζεται ανανέωση.";
         Assert.AreEqual( s, License.Instance.TitleBarText );
         Assert.AreEqual( Status.DifferentPackageId, License.Instance.Status );

@@ -31,7 +31,7 @@ namespace VelmeMex.Licensing.Tests
                 // A directory with a license file's name is removed too; Directory.Delete without
                 // recursion throws if it is not empty.
                 if (Directory.Exists(currentFile)) Directory.Delete(currentFile);
-                if (File.Exists(currentFile)) File.Delete(currentFile);
+                if (System.IO.File.Exists(currentFile)) System.IO.File.Delete(currentFile);
             }
         }
     }

@@ -22,8 +22,8 @@ namespace VelmeMex.TSystem.Xml
     public Comparison(string fileA, string fileB, string[] ignoreLinesThatContain = null, bool stopOnFirstDiff = true)
     {
       this.tagEquivalents = GetTagEquivalents();
-      this.ContentsA = Util.ReadAndBeautifyXml(fileA);
-      this.ContentsB = Util.ReadAndBeautifyXml(fileB);
+      this.ContentsA = VelmeMex.Xml.Util.ReadAndBeautifyXml(fileA);
+      this.ContentsB = VelmeMex.Xml.Util.ReadAndBeautifyXml(fileB);
 
       var aLines = ContentsA.Split(new[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
       var bLines = ContentsB.Split(new[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);

@@ -2,7 +2,7 @@ using System;
 using System.Diagnostics.CodeAnalysis;
 using System.Drawing;
 using VelmeMex.Applications;
-using Units;
+using static VelmeMex.Units;
 
 namespace VelmeMex.QuantityEstimation
 {

@@ -1,0 +1,97 @@
+Imports System.IO
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports UglyToad.PdfPig
+
+Namespace Tests
+''' <summary>
+''' A small document (table of contents, heading, formatted paragraph, table with a row span,
+''' image, header and footer) written as PDF and as RTF, and HTML text parsed into elements.
+''' </summary>
+<TestClass()> Public Class ConverterJobs
+
+    Private Shared Function SmallDocument() As Document
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Sections.Insert(0, TOC.Default_(doc, "Contents"))
+        Dim s As Section = doc.ActiveSection
+        ' One element per slot: the RTF converter takes each header or footer object once.
+        s.FirstPageHeader = New Paragraph("Report header", doc.GetStyle(Style.StyleType.Header))
+        s.OddPageHeader = New Paragraph("Report header", doc.GetStyle(Style.StyleType.Header))
+        s.EvenPageHeader = New Paragraph("Report header", doc.GetStyle(Style.StyleType.Header))
+        s.FirstPageFooter = HeadersFooters.FooterWithPageNumber(doc.GetStyle(Style.StyleType.PageNumber), "Page", "of")
+        s.OddPageFooter = HeadersFooters.FooterWithPageNumber(doc.GetStyle(Style.StyleType.PageNumber), "Page", "of")
+        s.EvenPageFooter = HeadersFooters.FooterWithPageNumber(doc.GetStyle(Style.StyleType.PageNumber), "Page", "of")
+
+        doc.Add(New Paragraph("Introduction", doc.GetStyle(Style.StyleType.Heading1)))
+        doc.Add(New Paragraph("Plain text with <b>bold</b> and <i>italic</i> words.", doc.PlainStyle))
+        Dim tbl As New Table(10, 2)
+        tbl.AddCell("Spanned", doc.PlainStyle, Nothing, Style.HorizontalAlignments.Left, Style.VerticalAlignments.Middle, 1, 2)
+        tbl.AddCell("Cell A", doc.PlainStyle)
+        tbl.AddCell("Cell B", doc.PlainStyle)
+        doc.Add(tbl)
+        Dim bmp As New Bitmap(40, 20)
+        Using g = System.Drawing.Graphics.FromImage(bmp) : g.Clear(Color.SteelBlue) : End Using
+        doc.Add(New Image(bmp, 3))
+        doc.AddPageBreak()
+        doc.Add(New Paragraph("Results", doc.GetStyle(Style.StyleType.Heading1)))
+        Return doc
+    End Function
+
+    ''' <summary>Words on the line of the given word, left to right.</summary>
+    Private Shared Function LineOf(page As UglyToad.PdfPig.Content.Page, word As String) As String
+        Dim w = page.GetWords().First(Function(x) x.Text = word)
+        Return String.Join(" ", page.GetWords().Where(Function(x) Math.Abs(x.BoundingBox.Bottom - w.BoundingBox.Bottom) < 2).
+                                    OrderBy(Function(x) x.BoundingBox.Left).Select(Function(x) x.Text))
+    End Function
+
+    <TestMethod()> Public Sub DocumentBecomesPdfWithTocAndPageNumbers()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        Dim converter As New PDFConverter("")
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(SmallDocument(), file), If(failure?.ToString, ""))
+
+        Using pdf = PdfDocument.Open(file)
+            ' Page 1 is the table of contents (numbered i), the content follows on pages 2 and 3.
+            Assert.AreEqual(3, pdf.NumberOfPages)
+            Dim toc = pdf.GetPage(1)
+            StringAssert.StartsWith(LineOf(toc, "Introduction"), "Introduction")
+            StringAssert.EndsWith(LineOf(toc, "Introduction"), " 2")
+            StringAssert.EndsWith(LineOf(toc, "Results"), " 3")
+            Assert.AreEqual("i", LineOf(toc, "i"))
+            Dim page2 As String = String.Join(" ", pdf.GetPage(2).GetWords().Select(Function(w) w.Text))
+            For Each expected In {"Report header", "Introduction", "Plain text with bold and italic words.", "Spanned", "Cell A", "Cell B", "Page 2 of 3"}
+                StringAssert.Contains(page2, expected)
+            Next
+            Assert.AreEqual(1, pdf.GetPage(2).GetImages().Count())
+            StringAssert.Contains(String.Join(" ", pdf.GetPage(3).GetWords().Select(Function(w) w.Text)), "Page 3 of 3")
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
+    <TestMethod()> Public Sub DocumentBecomesRtf()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".rtf")
+        Dim converter As New RTFConverter(False)
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(SmallDocument(), file), If(failure?.ToString, ""))
+        Dim rtf As String = IO.File.ReadAllText(file)
+        StringAssert.StartsWith(rtf, "{\rtf")
+        For Each expected In {"Introduction", "Results", "Spanned", "Cell A", "Report header", "\b", "\pict"}
+            StringAssert.Contains(rtf, expected)
+        Next
+        IO.File.Delete(file)
+    End Sub
+
+    <TestMethod()> Public Sub HtmlBecomesElements()
+        Dim doc As New Document("test", Template.Reports("", Nothing))
+        Dim elements = New HTMLParser(doc).ParseHtml("<h2>Heating</h2><p>Load <b>Q = 1,45 kW</b></p><page></page>").ToList()
+        Assert.AreEqual(3, elements.Count)
+        Assert.AreEqual(Style.StyleType.Heading2, CType(elements(0), Paragraph).Style.Type)
+        Dim parts = TextPart.FromFormattedText(CType(elements(1), Paragraph).Text)
+        Assert.AreEqual("Q = 1,45 kW", parts(1).Text)
+        CollectionAssert.AreEqual({TextPart.Formatting.Bold}, parts(1).Formattings.ToArray())
+        Assert.IsInstanceOfType(elements(2), GetType(PageBreak))
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,27 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+
+Namespace Tests
+<TestClass()>
+Public Class LocalizedStringsTests
+
+    ''' <summary>
+    ''' A translation file in the langres folder beside the program is read by its base name and
+    ''' language; placeholders take the values given, and a key it lacks reads "&lt;key&gt; not found".
+    ''' </summary>
+    <TestMethod()>
+    Public Sub ReadsStringsFromLangresResx()
+        Dim resx As String = ResourceFiles.GetResxFile("LocalizedStringsTest", "English")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(resx))
+        Assert.IsTrue(ResourceFiles.Save(resx, New Dictionary(Of String, String) From {
+            {"Title", "Heat losses"},
+            {"Msg_Copied", "{0} rooms copied to {1}"}
+        }))
+
+        Dim strings As New LocalizedStrings("LocalizedStringsTest_English")
+        Assert.AreEqual("Heat losses", strings("Title"))
+        Assert.AreEqual("3 rooms copied to Level 2", strings("Msg_Copied", "3", "Level 2"))
+        Assert.AreEqual("Missing_Key not found", strings("Missing_Key"))
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,76 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+
+Namespace Tests
+<TestClass()>
+Public Class UnitsTests
+
+    ''' <summary>
+    ''' The smallest application the settings code needs.
+    ''' </summary>
+    Private Class TestApplication
+        Inherits Applications.Application
+        Public Sub New()
+            MyBase.New(0, "UnitsTests", "Units tests")
+        End Sub
+        Public Overrides ReadOnly Property ProductUrl As String
+            Get
+                Return ""
+            End Get
+        End Property
+        Public Overrides ReadOnly Property MyDocumentsProjectsSubfolder As String
+            Get
+                Return "UnitsTests"
+            End Get
+        End Property
+        Public Overrides ReadOnly Property ProjectSchemaVersion As Version
+            Get
+                Return New Version(1, 0)
+            End Get
+        End Property
+        Public Overrides ReadOnly Property ProjectTemplateFile As String
+            Get
+                Return ""
+            End Get
+        End Property
+        Public Overrides ReadOnly Property Icon As String
+            Get
+                Return ""
+            End Get
+        End Property
+        Public Overrides ReadOnly Property FileExtensions As List(Of String)
+            Get
+                Return New List(Of String) From {"tst"}
+            End Get
+        End Property
+        Public Overrides Function GetAppSpecificTypeNameReplacements() As Dictionary(Of String, String)
+            Return New Dictionary(Of String, String)
+        End Function
+    End Class
+
+    <TestMethod()>
+    Public Sub ConvertsBetweenUnits()
+        Assert.AreEqual(3.28084, Units.Convert(1, Units.Length.meter, Units.Length.feet), 0.00001)
+        Assert.AreEqual(212, Units.Convert(100, Units.Temperature.CelsiusDegrees, Units.Temperature.FahreneitDegrees), 0.000001)
+        Assert.AreEqual(1000, Units.Convert(1, Units.Length.meter, Units.Length.mm), 0.000001)
+    End Sub
+
+    <TestMethod()>
+    Public Sub UnitSettingsAreSavedAndLoaded()
+        Applications.Application.SetInstance(New TestApplication())
+        Dim settings As UnitSettings = UnitSettings.Load()
+        Dim changed As New Units(settings.Units)
+        changed.Unit_Temperature = Units.Temperature.FahreneitDegrees
+        settings.SetUnits(changed)
+
+        Dim reloaded As UnitSettings = UnitSettings.Load()
+        Assert.AreEqual(CInt(Units.Temperature.FahreneitDegrees), reloaded.Units.Unit_Temperature)
+        Assert.AreEqual(CInt(Units.TemperatureDifference.FahreneitDegrees), reloaded.Units.Unit_TemperatureDifference)
+
+        Dim back As New Units(reloaded.Units)
+        back.Unit_Temperature = Units.Temperature.CelsiusDegrees
+        reloaded.SetUnits(back)
+        Assert.AreEqual(CInt(Units.Temperature.CelsiusDegrees), UnitSettings.Load().Units.Unit_Temperature)
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,36 @@
+using System.Collections.Generic;
+using System.Linq;
+
+namespace VelmeMex.TSystem.Collections
+{
+  public class Utils
+  {
+    /// <summary>
+    /// Every way of picking one item from each list, in list order; the count is the product of
+    /// the list sizes, and an empty list gives no combination.
+    /// </summary>
+    public static IEnumerable<IEnumerable<T>> GetAllCombinations<T>(params IEnumerable<T>[] lists)
+    {
+      IEnumerable<IEnumerable<T>> combinations = new[] { Enumerable.Empty<T>() };
+      foreach (var list in lists)
+      {
+        var items = list.ToList();
+        combinations = combinations.SelectMany(c => items, (c, item) => c.Concat(new[] { item })).ToList();
+      }
+      return combinations;
+    }
+
+    /// <summary>
+    /// One new dictionary with the entries of all the given ones, in order; on a repeated key the
+    /// later dictionary wins. Null dictionaries are skipped.
+    /// </summary>
+    public static Dictionary<TKey, TValue> MergeDictionaries<TKey, TValue>(params Dictionary<TKey, TValue>[] dictionaries)
+    {
+      var result = new Dictionary<TKey, TValue>();
+      foreach (var dictionary in dictionaries.Where(d => d != null))
+        foreach (var kvp in dictionary)
+          result[kvp.Key] = kvp.Value;
+      return result;
+    }
+  }
+}

@@ -1,0 +1,120 @@
+// Stand-in for the VectorDraw CAD engine's controls: vdControls.vdFramedControl (the framed
+// drawing control), VectorDraw.Professional.Control.VectorDrawBaseControl (the drawing surface)
+// and VectorDraw.Professional.Components.vdDocumentComponent (a document without a control).
+// Plain WinForms controls holding a document; nothing is drawn on screen.
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+using VectorDraw.Professional.vdObjects;
+
+namespace VectorDraw.Professional.Control
+{
+    public delegate void ActionDrawEventHandler(object sender, object action, bool isHideMode, ref bool cancel);
+    public delegate void InitializeDocumentEventHandler(vdDocument document);
+    public delegate void vdMouseEventHandler(MouseEventArgs e, ref bool cancel);
+    public delegate void vdMouseLeaveEventHandler(EventArgs e, ref bool cancel);
+
+    /// <summary>The drawing surface: a plain control holding the active document.</summary>
+    [ToolboxItem(false)]
+    public class VectorDrawBaseControl : UserControl
+    {
+        private vdDocument _document;
+
+        public event ActionDrawEventHandler ActionDraw;
+        public event InitializeDocumentEventHandler InitializeDocument;
+        public event vdMouseEventHandler vdMouseDown;
+        public event vdMouseEventHandler vdMouseUp;
+        public event vdMouseEventHandler vdMouseMove;
+        public event vdMouseEventHandler vdMouseWheel;
+        public event vdMouseLeaveEventHandler vdMouseLeave;
+
+        /// <summary>The document shown; created on first use (raising InitializeDocument).</summary>
+        [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public vdDocument ActiveDocument
+        {
+            get
+            {
+                if (_document == null)
+                {
+                    _document = new vdDocument();
+                    InitializeDocument?.Invoke(_document);
+                }
+                return _document;
+            }
+        }
+
+        public void SetActiveDocument(vdDocument document)
+        {
+            _document = document;
+            if (document != null) InitializeDocument?.Invoke(document);
+        }
+
+        [Browsable(false)]
+        public vdLayout LayOut { get { return ActiveDocument.ActiveLayOut; } }
+
+        public void SetCustomMousePointer(Cursor cursor) { Cursor = cursor ?? Cursors.Default; }
+        public void SetCursor(Cursor cursor) { Cursor = cursor ?? Cursors.Default; }
+
+        /// <summary>Raises ActionDraw as a running action would; returns whether a handler cancelled.</summary>
+        public bool RaiseActionDraw(object action, bool isHideMode)
+        {
+            bool cancel = false;
+            ActionDraw?.Invoke(this, action, isHideMode, ref cancel);
+            return cancel;
+        }
+
+        protected override void OnMouseDown(MouseEventArgs e) { bool c = false; vdMouseDown?.Invoke(e, ref c); if (!c) base.OnMouseDown(e); }
+        protected override void OnMouseUp(MouseEventArgs e) { bool c = false; vdMouseUp?.Invoke(e, ref c); if (!c) base.OnMouseUp(e); }
+        protected override void OnMouseMove(MouseEventArgs e) { bool c = false; vdMouseMove?.Invoke(e, ref c); if (!c) base.OnMouseMove(e); }
+        protected override void OnMouseWheel(MouseEventArgs e) { bool c = false; vdMouseWheel?.Invoke(e, ref c); if (!c) base.OnMouseWheel(e); }
+        protected override void OnMouseLeave(EventArgs e) { bool c = false; vdMouseLeave?.Invoke(e, ref c); if (!c) base.OnMouseLeave(e); }
+    }
+}
+
+namespace vdControls
+{
+    /// <summary>The framed drawing control: a plain UserControl holding a VectorDrawBaseControl.</summary>
+    public class vdFramedControl : UserControl
+    {
+        private readonly VectorDraw.Professional.Control.VectorDrawBaseControl _base;
+
+        public vdFramedControl()
+        {
+            _base = new VectorDraw.Professional.Control.VectorDrawBaseControl { Dock = DockStyle.Fill, Name = "BaseControl" };
+            Controls.Add(_base);
+        }
+
+        [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public VectorDraw.Professional.Control.VectorDrawBaseControl BaseControl { get { return _base; } }
+
+        [Browsable(false)]
+        public vdDocument ActiveDocument { get { return _base.ActiveDocument; } }
+
+        public bool DisplayPolarCoord { get; set; }
+        public uint HistoryLines { get; set; } = 3;
+        public uint PropertyGridWidth { get; set; } = 300;
+        public bool EnableAutoGripOn { get; set; } = true;
+        public bool DisableVdrawDxf { get; set; }
+        public string LoadMenutxt { get; set; } = "";
+        public string LoadCommandstxt { get; set; } = "";
+        public System.Drawing.Size ImageScalingSize { get; set; } = new System.Drawing.Size(16, 16);
+        public bool ShowCommandLine { get; set; }
+        public bool ShowLayoutTab { get; set; }
+        public bool ShowPropertyGrid { get; set; }
+        public bool ShowStatusBar { get; set; }
+        public bool ShowMenu { get; set; }
+
+        public void SetStatusBarText(string text) { Text = text; }
+    }
+}
+
+namespace VectorDraw.Professional.Components
+{
+    /// <summary>A document without a control, for building drawings in code.</summary>
+    public class vdDocumentComponent : Component
+    {
+        public vdDocumentComponent() { }
+        public vdDocumentComponent(IContainer container) { container?.Add(this); }
+        public vdDocument Document { get; } = new vdDocument();
+    }
+}

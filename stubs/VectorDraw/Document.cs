@@ -1,0 +1,168 @@
+// Stand-in for VectorDraw.Professional.vdObjects.vdDocument and vdLayout (the VectorDraw CAD
+// engine's drawing document). The document keeps its layouts, layers, blocks and tables; "view"
+// calls (zoom, redraw) only record the view box. Open/SaveAs read and write the stand-in's own
+// plain text format (see DrawingFile).
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using VectorDraw.Geometry;
+using VectorDraw.Professional.Internal;
+using VectorDraw.Professional.vdCollections;
+using VectorDraw.Professional.vdFigures;
+using VectorDraw.Professional.vdPrimaries;
+
+namespace VectorDraw.Professional.vdObjects
+{
+    /// <summary>A model or paper space: its figures and view.</summary>
+    [Serializable]
+    public class vdLayout : vdPrimary
+    {
+        public vdLayout() { }
+        public vdLayout(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; }
+        public string Name { get; set; } = "Model";
+        public vdEntities Entities { get; set; } = new vdEntities();
+        public Box BoundingBox { get { return Entities.GetBoundingBox(); } }
+        public Box GetExtents() { return Entities.GetBoundingBox(); }
+        public gPoint ViewCenter { get; set; } = new gPoint();
+        public Color BkColorEx { get; set; } = Color.White;
+        public double ViewSize { get; set; } = 10;
+        public void ZoomExtents()
+        {
+            var b = Entities.GetBoundingBox();
+            if (b.IsEmpty) return;
+            ViewCenter = b.MidPoint;
+            ViewSize = Math.Max(b.Height, b.Width);
+        }
+        public void ZoomScale(double scale) { if (scale != 0) ViewSize /= scale; }
+    }
+
+    [Serializable]
+    public class vdLayouts : vdCollections.vdNamedCollection<vdLayout>
+    {
+        public vdLayouts() : base(l => l.Name) { }
+    }
+
+    /// <summary>Background and render settings the code sets.</summary>
+    [Serializable]
+    public class vdRenderGlobalProperties
+    {
+        public bool ShowUCSAxis { get; set; }
+        public Color SelectingCrossColor { get; set; } = Color.Green;
+        public Color SelectingWindowColor { get; set; } = Color.Blue;
+        public bool AxisSize { get; set; }
+        public string CustomRenderTypeName { get; set; } = "";
+    }
+
+    /// <summary>The drawing document.</summary>
+    [Serializable]
+    public class vdDocument : vdPrimary
+    {
+        public vdDocument()
+        {
+            SetUnRegisterDocument(this);
+            New();
+        }
+
+        public event EventHandler AfterOpenDocument;
+        public event EventHandler AfterNewDocument;
+
+        public string FileName { get; set; } = "";
+        public vdLayout Model { get; private set; }
+        public vdLayouts LayOuts { get; private set; }
+        public vdLayout ActiveLayOut { get; set; }
+        public vdLayers Layers { get; private set; }
+        public vdLayer ActiveLayer { get; set; }
+        public vdBlocks Blocks { get; private set; }
+        public vdHatchPatterns HatchPatterns { get; private set; }
+        public vdLineTypes LineTypes { get; private set; }
+        public vdImageDefs Images { get; private set; }
+        public vdSelections Selections { get; private set; }
+        public Dictionary<string, object> TextStyles { get; } = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+        public Dictionary<string, object> DimStyles { get; } = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+        public List<Color> Palette { get; } = new List<Color> { Color.Black, Color.Red, Color.Yellow, Color.Green, Color.Cyan, Color.Blue, Color.Magenta, Color.White };
+        public vdRenderGlobalProperties GlobalRenderProperties { get; } = new vdRenderGlobalProperties();
+        public Color Background { get; set; } = Color.White;
+        public bool ShowUCSAxis { get; set; }
+        public bool EnableAutoGripOn { get; set; } = true;
+        public bool PenCapsSquare { get; set; }
+        public bool UndoHistoryEnabled { get; set; } = true;
+        public bool IsModified { get; set; }
+        public object Tag2 { get; set; }
+        public Size ImageSaveSize { get; set; } = new Size(800, 600);
+
+        /// <summary>Starts an empty drawing: one model layout, layer "0", the SOLID line type.</summary>
+        public void New()
+        {
+            Model = new vdLayout(this, "Model");
+            LayOuts = new vdLayouts { Owner = this };
+            ActiveLayOut = Model;
+            Layers = new vdLayers { Owner = this };
+            ActiveLayer = Layers.Add("0");
+            Blocks = new vdBlocks { Owner = this };
+            HatchPatterns = new vdHatchPatterns { Owner = this };
+            LineTypes = new vdLineTypes { Owner = this };
+            LineTypes.Add("SOLID");
+            Images = new vdImageDefs { Owner = this };
+            Selections = new vdSelections();
+            FileName = "";
+            IsModified = false;
+            AfterNewDocument?.Invoke(this, EventArgs.Empty);
+        }
+
+        public vdEntities ActiveLayOutEntities { get { return ActiveLayOut.Entities; } }
+
+        public void ClearLayoutEntities() { Model.Entities.RemoveAll(); }
+        public void ZoomExtents() { ActiveLayOut.ZoomExtents(); }
+        public void ZoomScale(double scale) { ActiveLayOut.ZoomScale(scale); }
+        public void ZoomWindow(gPoint p1, gPoint p2) { var b = new Box(p1, p2); ActiveLayOut.ViewCenter = b.MidPoint; ActiveLayOut.ViewSize = Math.Max(b.Width, b.Height); }
+        public void Redraw(bool refresh) { }
+        public void Update() { }
+        public void Invalidate() { }
+
+        /// <summary>Finds an object by handle among the layouts' figures, layers and blocks.</summary>
+        public vdPrimary FindFromHandle(long handle)
+        {
+            return (vdPrimary)Model.Entities.FindFromHandle(handle)
+                ?? LayOuts.SelectMany(l => l.Entities).FirstOrDefault(f => f.Handle == handle)
+                ?? (vdPrimary)Layers.FirstOrDefault(l => l.Handle == handle)
+                ?? Blocks.FirstOrDefault(b => b.Handle == handle);
+        }
+
+        /// <summary>Reads a drawing written by SaveAs; False when the file is missing or not in that format.</summary>
+        public bool Open(string fileName)
+        {
+            try
+            {
+                New();
+                DrawingFile.Read(this, fileName);
+                FileName = fileName;
+                AfterOpenDocument?.Invoke(this, EventArgs.Empty);
+                return true;
+            }
+            catch (Exception ex) when (ex is System.IO.IOException || ex is FormatException || ex is UnauthorizedAccessException)
+            {
+                return false;
+            }
+        }
+
+        /// <summary>Writes the model's figures, layers and blocks in the stand-in's text format.</summary>
+        public bool SaveAs(string fileName)
+        {
+            try
+            {
+                DrawingFile.Write(this, fileName);
+                FileName = fileName;
+                IsModified = false;
+                return true;
+            }
+            catch (Exception ex) when (ex is System.IO.IOException || ex is UnauthorizedAccessException)
+            {
+                return false;
+            }
+        }
+
+        public bool Save() { return !string.IsNullOrEmpty(FileName) && SaveAs(FileName); }
+        public void Close() { New(); }
+    }
+}
