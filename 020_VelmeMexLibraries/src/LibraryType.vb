@@ -16,7 +16,6 @@ Public Enum LibraryType
 
     VelmeMex = 0
     ' The program's own, shipped libraries, by the names their callers use.
-    Velmemex = VelmeMex
     VelmeMexLibrary = VelmeMex
     VelmeMexMainLibrary = VelmeMex
     VelmeMexStandard = VelmeMex

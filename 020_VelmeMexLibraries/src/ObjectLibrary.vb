@@ -172,7 +172,7 @@ Partial Public MustInherit Class ObjectLibrary
     ''' </summary>
     Public Shared Sub Open(ByVal library As ObjectLibrary)
         Try
-            Dim readSchemaVersion As Version = library.ReadSchemaVersionFromFile
+            Dim readSchemaVersion As System.Version = library.ReadSchemaVersionFromFile
             If readSchemaVersion < library.CurrentSchemaVersion Then
                 'need to update/convert the library
                 library.UpdateSchema()
@@ -228,21 +228,21 @@ Partial Public MustInherit Class ObjectLibrary
     ''' Derived libraries raise this value. Any file below it is passed through UpdateSchema on
     ''' Open.
     ''' </summary>
-    Public Overridable ReadOnly Property CurrentSchemaVersion As Version
+    Public Overridable ReadOnly Property CurrentSchemaVersion As System.Version
         Get
-            Return New Version(1, 0, 0, 0)
+            Return New System.Version(1, 0, 0, 0)
         End Get
     End Property
 
     ''' <summary>
     ''' Read the version on the Xml file to see which version of the library this is...
     ''' </summary>
-    Protected ReadOnly Property ReadSchemaVersionFromFile As Version
+    Protected ReadOnly Property ReadSchemaVersionFromFile As System.Version
         Get
             Dim result As String = XMLUtil.ReadXMLElementFromPath(Filename, "/SchemaVersion/")
-            Dim version As New Version(0, 0, 0, 0)
+            Dim version As New System.Version(0, 0, 0, 0)
             If result.Trim <> "" Then
-                version = New Version(result)
+                version = New System.Version(result)
             End If
             Return version
         End Get

@@ -109,10 +109,10 @@ Public Class Settings
     ''' </summary>
     Private _LastBackupDate As New DataTypes.TDate(Now, True)
     Private _LastReminderDate As New DataTypes.TDate(Now, True)
-    Private _RemindBackup As New DataTypes.TBoolean(True, True, valueList:="YesNo")
+    Private _RemindBackup As New DataTypes.TBoolean(True, True, Format:="YesNo")
     Private _RemindBackupDaysInternal As New DataTypes.TInteger(15)
     Private _SymbolThumbSize As New DataTypes.TInteger(100)
-    Private _AllowEdit As New DataTypes.TBoolean(False, True, valueList:="YesNo")
+    Private _AllowEdit As New DataTypes.TBoolean(False, True, Format:="YesNo")
 
 
     Public Property SymbolThumbSize As Integer

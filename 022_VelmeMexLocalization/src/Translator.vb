@@ -45,7 +45,7 @@ Public Class Translator
 			RaiseEvent TranslationFinished(StringToTranslate, fromLanguageCode, toLanguageCode)
 
 			Return res
-		Catch ex As Net.WebException
+		Catch ex As WebException
 			Return ""
 		End Try
 	End Function

@@ -20,10 +20,10 @@ Public Class pnlDescriptions
     'Events
     Public Event DataChanged(ByVal cmd As Command, ByVal sender As Object) Implements IDataChanger.DataChanged
     Public Event FocusRibbonTab(TabKey As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(sender As IHasToolSet, e As IHasToolSet.GetToolEventArgs) Implements IHasToolSet.GetTool
+    Public Event GetTool(toolKey As String, ByRef tool As Tool) Implements IHasToolSet.GetTool
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
-    Public Event GenericEvent(ByVal sender As [Object], ByVal e As GenericEvents.GenericEventArgs) Implements IRaisesGenericEvent.GenericEvent
-    Public Event DeleteRibbonGroupTools(ToolGroup As RibbonGroup) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event GenericEvent(sender As Object, name As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event DeleteRibbonGroupTools(key As String) Implements IHasToolSet.DeleteRibbonGroupTools
     Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
         _Toolset.UpdateToolState(ToolKey, e)
     End Sub

@@ -150,12 +150,12 @@ Public Class pnlEngineers
 
 		Return _Toolset
 	End Function
-	Public ReadOnly Property PanelTree As TreeView
+	Public ReadOnly Property PanelTree As TreeView Implements ISetsHistoryCheckPoints.PanelTree
 		Get
 			Return Nothing
 		End Get
 	End Property
-	Public ReadOnly Property PanelTree_SelectedNodeName As String
+	Public ReadOnly Property PanelTree_SelectedNodeName As String Implements ISetsHistoryCheckPoints.PanelTree_SelectedNodeName
 		Get
 			Return ""
 		End Get
@@ -519,7 +519,7 @@ Public Class pnlEngineers
 		End Select
 	End Sub
 
-	Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Windows.Forms.Keys)
+	Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Windows.Forms.Keys) Implements IReceivesActions.ProcessKeyStroke
 		If lCtrl And KeyCode = Keys.A Then
 			SelectAllDBGridRows(GridEngineers)
 		End If
@@ -534,7 +534,7 @@ Public Class pnlEngineers
 	'''περιέχουν τις μεταφράσεις του στο support 
 	''' </summary>
 	''' <returns></returns>
-	Public ReadOnly Property ResxFiles As List(Of String) Implements IReceivesActions.ResxFiles
+	Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
 		Get
 			Return ResourceFiles.GetResxFiles(Me.Name)
 		End Get

@@ -39,9 +39,11 @@ Public Class ExcelImporter
             dt.Columns.Add(name, GetType(Object))
         Next
         While reader.Read()
-            Dim values(reader.FieldCount - 1) As Object
-            reader.GetValues(values)
-            dt.Rows.Add(values.Take(dt.Columns.Count).Select(Function(v) If(v, DBNull.Value)).ToArray())
+            Dim row As DataRow = dt.NewRow()
+            For i As Integer = 0 To System.Math.Min(reader.FieldCount, dt.Columns.Count) - 1
+                row(i) = If(reader.GetValue(i), DBNull.Value)
+            Next
+            dt.Rows.Add(row)
         End While
         Return dt
     End Function

@@ -1318,7 +1318,7 @@ Public Class Grids
     Dim bandsCount As Integer = grid.DisplayLayout.Bands.Count
     Dim rowsCount As Integer = grid.Rows.Count
     Dim t As New TSystem.Text.Table(Of Object)(Nothing, New String() {})
-    t.Stringify(Nothing)
+    t.Stringify(CType(Nothing, TSystem.Text.StringTabulationOptions))
 
     ' Rows without a Cells collection are skipped.
     Dim s As List(Of UltraGridRow) = grid.Rows.

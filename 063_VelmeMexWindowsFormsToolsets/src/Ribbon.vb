@@ -127,7 +127,7 @@ Public Class Ribbon
     End Sub
 
     Public Sub AddTabs(ByVal ParamArray Tabs As RibbonTab())
-        For Each Tab In Tabs
+        For Each Tab As RibbonTab In Tabs
             _Tabs.Add(Tab)
         Next
     End Sub

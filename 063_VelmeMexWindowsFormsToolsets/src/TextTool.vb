@@ -7,7 +7,7 @@ Imports VelmeMex.WindowsForms.Toolsets.NCFUtilities
 Public Class TextTool
     Inherits Panel
     Friend WithEvents textbox As New System.Windows.Forms.TextBox
-    Friend WithEvents lbl As New Label
+    Friend WithEvents lbl As New System.Windows.Forms.Label
 
     Private _Key As String
     ''' <summary>

@@ -271,7 +271,7 @@ Public Class Toolset
     Public ReadOnly Property RibbonGroups As List(Of RibbonGroup)
         Get
             Dim BarGroups As New List(Of RibbonGroup)
-            For Each Tab In Ribbon.Tabs
+            For Each Tab As RibbonTab In Ribbon.Tabs
                 For Each g In Tab.Groups
                     BarGroups.Add(g)
                 Next
@@ -556,7 +556,7 @@ Public Class Toolset
         Dim RibbonTabsNode = RibbonNode.Nodes.Add("Tabs")
         RibbonNode.Expand()
 
-        For Each tab In _Ribbon.Tabs
+        For Each tab As RibbonTab In _Ribbon.Tabs
             Dim TabNode As TreeNode = RibbonTabsNode.Nodes.Add(tab.Key)
             TabNode.Nodes.Add("Visible=" & tab.Visible)
             For Each g In tab.Groups

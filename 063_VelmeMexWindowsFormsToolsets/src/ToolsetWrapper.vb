@@ -23,9 +23,9 @@ Public Class ToolsetWrapper
     ''' InvalidCastException.
     ''' </summary>
     Public Class RibbonTabComparer
-        Implements Collections.Generic.IComparer(Of Infragistics.Win.UltraWinToolbars.RibbonTab)
+        Implements System.Collections.Generic.IComparer(Of Infragistics.Win.UltraWinToolbars.RibbonTab)
 
-        Public Function Compare(ByVal x As Infragistics.Win.UltraWinToolbars.RibbonTab, ByVal y As Infragistics.Win.UltraWinToolbars.RibbonTab) As Integer Implements Collections.Generic.IComparer(Of Infragistics.Win.UltraWinToolbars.RibbonTab).Compare
+        Public Function Compare(ByVal x As Infragistics.Win.UltraWinToolbars.RibbonTab, ByVal y As Infragistics.Win.UltraWinToolbars.RibbonTab) As Integer Implements System.Collections.Generic.IComparer(Of Infragistics.Win.UltraWinToolbars.RibbonTab).Compare
             Dim tagX As Integer = CInt(x.Tag)
             Dim tagY As Integer = CInt(y.Tag)
 

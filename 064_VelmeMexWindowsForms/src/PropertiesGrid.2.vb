@@ -19,7 +19,7 @@ Partial Public Class PropertiesGrid
     Public Event ToolClick As ToolClickEventHandler
     Public Event BeforeInitializeProperty As BeforeInitializePropertyEventHandler
 
-    Private Sub SpinButtonClick(sender As Object, e As Infragistics.Win.UltraWinEditors.SpinButtonClickEventArgs)
+    Private Sub SpinButtonClick(sender As Object, e As Global.Infragistics.Win.UltraWinEditors.SpinButtonClickEventArgs)
 
         Dim lSpinButton As SpinEditorButton = sender
         Dim lNode As UltraTreeNode = lSpinButton.Tag
@@ -38,9 +38,9 @@ Partial Public Class PropertiesGrid
 
         Dim newCurrentvalue As Decimal = lCurrentValue
 
-        If (e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.NextItem) Then
+        If (e.ButtonType = Global.Infragistics.Win.UltraWinEditors.SpinButtonItem.NextItem) Then
             newCurrentvalue = lCurrentValue + lPropData.NumericIncrement
-        ElseIf (e.ButtonType = Infragistics.Win.UltraWinEditors.SpinButtonItem.PreviousItem) Then
+        ElseIf (e.ButtonType = Global.Infragistics.Win.UltraWinEditors.SpinButtonItem.PreviousItem) Then
             newCurrentvalue = lCurrentValue - lPropData.NumericIncrement
         End If
 
@@ -62,7 +62,7 @@ Partial Public Class PropertiesGrid
         Dim lUltraDropDown As UltraDropDown = sender
 
         Dim lNode As UltraTreeNode = lUltraDropDown.Tag
-        Dim lValueEditor As Infragistics.Win.EditorWithText = lNode.Cells("Value").EditorResolved
+        Dim lValueEditor As Global.Infragistics.Win.EditorWithText = lNode.Cells("Value").EditorResolved
         Dim lOldvalue = lNode.Cells("Value").Value
 
         Dim lNewValue = lUltraDropDown.SelectedRow.Cells("Object").Value
@@ -115,11 +115,11 @@ Partial Public Class PropertiesGrid
 
                 If lPropData.AllowEdit Then
                     Node.Cells("Value").AllowEdit = AllowCellEdit.Full
-                    Node.Override.CellClickAction = Infragistics.Win.UltraWinTree.CellClickAction.EditCell
+                    Node.Override.CellClickAction = Global.Infragistics.Win.UltraWinTree.CellClickAction.EditCell
                     Node.Cells("Value").Appearance.ForeColor = Color.DarkRed
                 Else
                     Node.Cells("Value").AllowEdit = AllowCellEdit.ReadOnly
-                    Node.Override.CellClickAction = Infragistics.Win.UltraWinTree.CellClickAction.SelectNodeOnly
+                    Node.Override.CellClickAction = Global.Infragistics.Win.UltraWinTree.CellClickAction.SelectNodeOnly
                     Node.Cells("Value").Appearance.ForeColor = Color.DarkBlue
                 End If
 
@@ -143,9 +143,9 @@ Partial Public Class PropertiesGrid
                     Case TypeOf lValueEditor Is EditorWithCombo
                         Dim lEditor As EditorWithCombo = lValueEditor
                         If lPropData.AllowEdit Then
-                            lEditor.ButtonDisplayStyle = Infragistics.Win.ButtonDisplayStyle.OnMouseEnter
+                            lEditor.ButtonDisplayStyle = Global.Infragistics.Win.ButtonDisplayStyle.OnMouseEnter
                         Else
-                            lEditor.ButtonDisplayStyle = Infragistics.Win.ButtonDisplayStyle.Always
+                            lEditor.ButtonDisplayStyle = Global.Infragistics.Win.ButtonDisplayStyle.Always
                         End If
 
                     Case TypeOf lValueEditor Is EmbeddableEditorButtonBase

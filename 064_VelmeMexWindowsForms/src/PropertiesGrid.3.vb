@@ -22,7 +22,7 @@ Partial Public Class PropertiesGrid
 
 #Region "control util functions"
 
-	Private Sub ultraTree1_BeforeCellEnterEditMode(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.BeforeCellEnterEditModeEventArgs) Handles ultraTree1.BeforeCellEnterEditMode
+	Private Sub ultraTree1_BeforeCellEnterEditMode(ByVal sender As Object, ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellEnterEditModeEventArgs) Handles ultraTree1.BeforeCellEnterEditMode
 		If e.Node.Tag Is Nothing Then Exit Sub
 		If Not Editable Then
 			e.Cancel = True
@@ -79,7 +79,7 @@ Partial Public Class PropertiesGrid
 					e.Node.Cells("Value").Value = 0
 				End If
 			Case EditorTypes.URL
-				Dim ceditor As Infragistics.Win.ControlContainerEditor = CType(e.Node.Cells("Value").Editor, Infragistics.Win.ControlContainerEditor)
+				Dim ceditor As Global.Infragistics.Win.ControlContainerEditor = CType(e.Node.Cells("Value").Editor, Global.Infragistics.Win.ControlContainerEditor)
 				Dim lConatinedControl As LinkLabel = CType(ceditor.EditingControl, LinkLabel)
 				' Entering edit mode on a URL cell opens the link.
 				UrlClicked(lConatinedControl, New System.EventArgs)
@@ -90,8 +90,8 @@ Partial Public Class PropertiesGrid
 
 	End Sub
 
-	Private Sub TextEditorButtonClick(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinEditors.EditorButtonEventArgs)
-		Dim node As UltraTreeNode = CType(DirectCast(sender, Infragistics.Win.UltraWinEditors.UltraTextEditor).Tag, UltraTreeNode)
+	Private Sub TextEditorButtonClick(ByVal sender As Object, ByVal e As Global.Infragistics.Win.UltraWinEditors.EditorButtonEventArgs)
+		Dim node As UltraTreeNode = CType(DirectCast(sender, Global.Infragistics.Win.UltraWinEditors.UltraTextEditor).Tag, UltraTreeNode)
 		Dim pdata As PropData = CType(node.Tag, PropData)
 
 		Select Case pdata.EditorType
@@ -169,7 +169,7 @@ Partial Public Class PropertiesGrid
 	End Function
 
 	Private Sub ExtraNumericButton_Click(sender As Object, e As EventArgs)
-		Dim node As UltraTreeNode = CType(DirectCast(sender, Infragistics.Win.UltraWinEditors.EditorButton).Tag, UltraTreeNode)
+		Dim node As UltraTreeNode = CType(DirectCast(sender, Global.Infragistics.Win.UltraWinEditors.EditorButton).Tag, UltraTreeNode)
 		Dim pdata As PropData = CType(node.Tag, PropData)
 
 		RaiseEvent PropertyButtonClicked(Me, pdata)
@@ -180,22 +180,22 @@ Partial Public Class PropertiesGrid
 #Region "ultraTree1_Mouseup"
 	Private Sub UltraTree_Mouseup(sender As Object, e As MouseEventArgs) Handles ultraTree1.MouseUp
 		If e.Button = Windows.Forms.MouseButtons.Left Then
-			Dim e1 As Infragistics.Win.UIElement = ultraTree1.UIElement
-			Dim i1 As Infragistics.Win.UIElement = Nothing
+			Dim e1 As Global.Infragistics.Win.UIElement = ultraTree1.UIElement
+			Dim i1 As Global.Infragistics.Win.UIElement = Nothing
 			If e1 IsNot Nothing Then
 				i1 = e1.ElementFromPoint(e.Location)
 			End If
 
-			Dim celluie As Infragistics.Win.UltraWinTree.UltraTreeNodeCellUIElement = Nothing
-			Dim buttonuie As Infragistics.Win.UltraWinEditors.EditorButtonUIElement = Nothing
+			Dim celluie As Global.Infragistics.Win.UltraWinTree.UltraTreeNodeCellUIElement = Nothing
+			Dim buttonuie As Global.Infragistics.Win.UltraWinEditors.EditorButtonUIElement = Nothing
 			' Walks up from the hit element to its cell, keeping the innermost editor button
 			' passed on the way. This tells a Next/Prev click apart from a click elsewhere in the
 			' cell.
 			While i1 IsNot Nothing
 				If buttonuie Is Nothing Then
-					buttonuie = TryCast(i1, Infragistics.Win.UltraWinEditors.EditorButtonUIElement)
+					buttonuie = TryCast(i1, Global.Infragistics.Win.UltraWinEditors.EditorButtonUIElement)
 				End If
-				celluie = TryCast(i1, Infragistics.Win.UltraWinTree.UltraTreeNodeCellUIElement)
+				celluie = TryCast(i1, Global.Infragistics.Win.UltraWinTree.UltraTreeNodeCellUIElement)
 				If celluie IsNot Nothing Then
 					Exit While
 				End If
@@ -211,7 +211,7 @@ Partial Public Class PropertiesGrid
 						If Not pdata.AllowEdit Then
 							Select Case pdata.EditorType
 								Case EditorTypes.URL
-									Dim ceditor As Infragistics.Win.ControlContainerEditor = CType(celluie.Node.Cells("Value").Editor, Infragistics.Win.ControlContainerEditor)
+									Dim ceditor As Global.Infragistics.Win.ControlContainerEditor = CType(celluie.Node.Cells("Value").Editor, Global.Infragistics.Win.ControlContainerEditor)
 									Dim lConatinedControl As LinkLabel = CType(ceditor.EditingControl, LinkLabel)
 									UrlClicked(lConatinedControl, New System.EventArgs)
 								Case EditorTypes.ObjectList
@@ -257,7 +257,7 @@ Partial Public Class PropertiesGrid
 
 	Private Sub UrlChanged(ByVal sender As Object, ByVal e As EventArgs)
 		Dim textbox As System.Windows.Forms.TextBox = CType(sender, TextBox)
-		Dim node As Infragistics.Win.UltraWinTree.UltraTreeNode = CType(textbox.Tag, Infragistics.Win.UltraWinTree.UltraTreeNode)
+		Dim node As Global.Infragistics.Win.UltraWinTree.UltraTreeNode = CType(textbox.Tag, Global.Infragistics.Win.UltraWinTree.UltraTreeNode)
 		node.Cells("Value").Value = textbox.Text
 	End Sub
 
@@ -289,7 +289,7 @@ Partial Public Class PropertiesGrid
 
 #Region "grid change"
 
-	Private Sub ultraTree1_BeforeCellExitEditMode(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) Handles ultraTree1.BeforeCellExitEditMode
+	Private Sub ultraTree1_BeforeCellExitEditMode(ByVal sender As Object, ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) Handles ultraTree1.BeforeCellExitEditMode
 		If Not e.ApplyChanges Then Exit Sub
 
 		If e.Node.Tag Is Nothing Then Exit Sub
@@ -305,7 +305,7 @@ Partial Public Class PropertiesGrid
 
 	End Sub
 
-	Private Function GetNewValue(ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Object
+	Private Function GetNewValue(ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Object
 		' Under unit tests no editor is active, so the cell value is read instead of the editor
 		' value.
 		If UnitTestsUtil.InUnitTests Then
@@ -315,7 +315,7 @@ Partial Public Class PropertiesGrid
 		End If
 	End Function
 
-	Private Function ValidateNewValue(ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
+	Private Function ValidateNewValue(ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
 		' type
 		If MustValidateNewValueType(e) Then
 			If Not ValidateNewValueType(e) Then
@@ -339,14 +339,14 @@ Partial Public Class PropertiesGrid
 		Return lresult
 	End Function
 
-	Private Function MustValidateNewValueType(ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
+	Private Function MustValidateNewValueType(ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
 		Dim pdata As PropData = CType(e.Node.Tag, PropData)
 		' Combobox values are taken as-is, matching CellValueChanged, which also skips conversion
 		' for Combobox.
 		Return (Not pdata.EditorType = EditorTypes.Combobox)
 	End Function
 
-	Private Function ValidateNewValueType(ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
+	Private Function ValidateNewValueType(ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
 		Try
 			Dim newValue As Object = GetNewValue(e)
 			Dim expectedType As Type = GetExpectedValueType(e)
@@ -357,7 +357,7 @@ Partial Public Class PropertiesGrid
 		End Try
 	End Function
 
-	Private Function GetExpectedValueType(ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Type
+	Private Function GetExpectedValueType(ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Type
 		Dim pdata As PropData = CType(e.Node.Tag, PropData)
 
 		If pdata.IsUnbound Then
@@ -370,7 +370,7 @@ Partial Public Class PropertiesGrid
 		End If
 	End Function
 
-	Private Function MustValidateNewValueRange(ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
+	Private Function MustValidateNewValueRange(ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
 		Dim newValue As Object = GetNewValue(e)
 		' Nothing skips the range check, which would otherwise call ToString on it.
 		If newValue Is Nothing Then Return False
@@ -379,7 +379,7 @@ Partial Public Class PropertiesGrid
 		Return (pdata.EditorType = EditorTypes.NumericUpDown)
 	End Function
 
-	Private Function ValidateNewValueRange(ByVal e As Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
+	Private Function ValidateNewValueRange(ByVal e As Global.Infragistics.Win.UltraWinTree.BeforeCellExitEditModeEventArgs) As Boolean
 		Dim newValue As Object = GetNewValue(e)
 		Dim newNumeric As Decimal
 		' Non-numeric text fails. Both bounds are inclusive: with Min 0 and Max 10, 10 passes and
@@ -390,7 +390,7 @@ Partial Public Class PropertiesGrid
 		Return (newNumeric >= pdata.NumericMinValue AndAlso newNumeric <= pdata.NumericMaxValue)
 	End Function
 
-	Private Sub ultraTree1_AfterCellExitEditMode(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.AfterCellExitEditModeEventArgs) Handles ultraTree1.AfterCellExitEditMode
+	Private Sub ultraTree1_AfterCellExitEditMode(ByVal sender As Object, ByVal e As Global.Infragistics.Win.UltraWinTree.AfterCellExitEditModeEventArgs) Handles ultraTree1.AfterCellExitEditMode
 		If e.Node.Tag Is Nothing Then Exit Sub
 		If e.Node.Tag.GetType IsNot GetType(PropData) Then Exit Sub
 
@@ -404,7 +404,7 @@ Partial Public Class PropertiesGrid
 		End Select
 	End Sub
 
-	Private Sub ultraTree1_CellValueChanged(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.CellValueChangedEventArgs) Handles ultraTree1.CellValueChanged
+	Private Sub ultraTree1_CellValueChanged(ByVal sender As Object, ByVal e As Global.Infragistics.Win.UltraWinTree.CellValueChangedEventArgs) Handles ultraTree1.CellValueChanged
 		If _lCellValueChangedByCode Then Exit Sub
 
 		If e.Node.Tag Is Nothing Then Exit Sub
@@ -539,7 +539,7 @@ Partial Public Class PropertiesGrid
 
 	Private Sub ValueUpdatedByTrackBar(sender As Object, e As EventArgs)
 		Dim trackbar As UltraTrackBar = CType(sender, UltraTrackBar)
-		Dim node As UltraTreeNode = CType(DirectCast(sender, Infragistics.Win.UltraWinEditors.UltraTrackBar).Tag, UltraTreeNode)
+		Dim node As UltraTreeNode = CType(DirectCast(sender, Global.Infragistics.Win.UltraWinEditors.UltraTrackBar).Tag, UltraTreeNode)
 		node.Cells("Value").EditorResolved.Value = trackbar.Value
 	End Sub
 
@@ -548,13 +548,13 @@ Partial Public Class PropertiesGrid
 #Region "combobox / enumcombobox"
 
 	Private Sub InitializeDropDownEditor(ByVal sender As Object, ByVal e As BeforeEditorButtonDropDownEventArgs)
-		Dim b As Infragistics.Win.UltraWinEditors.DropDownEditorButton
+		Dim b As Global.Infragistics.Win.UltraWinEditors.DropDownEditorButton
 		If TypeOf (sender) Is DropDownEditorButton Then
 			b = CType(sender, DropDownEditorButton)
 		Else
 			' When the sender is the editor itself, its first right button is taken as the
 			' drop-down.
-			b = CType(CType(sender, Infragistics.Win.EditorWithText).ButtonsRight.Item(0), DropDownEditorButton)
+			b = CType(CType(sender, Global.Infragistics.Win.EditorWithText).ButtonsRight.Item(0), DropDownEditorButton)
 		End If
 
 

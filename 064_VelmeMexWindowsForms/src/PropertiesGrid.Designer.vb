@@ -1,12 +1,12 @@
 Partial Class PropertiesGrid
     Inherits System.Windows.Forms.UserControl
 
-    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Top As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
-    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Top As Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom As Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
     Friend WithEvents pnlDescriptionControl As System.Windows.Forms.Panel
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
-    Friend WithEvents UltraToolTipManager1 As Infragistics.Win.UltraWinToolTip.UltraToolTipManager
-    Friend WithEvents ultraTree1 As Infragistics.Win.UltraWinTree.UltraTree
+    Friend WithEvents UltraToolTipManager1 As Global.Infragistics.Win.UltraWinToolTip.UltraToolTipManager
+    Friend WithEvents ultraTree1 As Global.Infragistics.Win.UltraWinTree.UltraTree
 
     Private _Strings As Dictionary(Of String, String)
     Private _EdittingCellOriginalValue As Object
@@ -19,11 +19,11 @@ Partial Class PropertiesGrid
     Private _UpdatingComboItemsFlag As Boolean
     Private _lCellValueChangedByCode As Boolean
     Private _lClickByCode As Boolean
-    Private _ToolbarLabel As Infragistics.Win.UltraWinToolbars.LabelTool
-    Private _pinButton As Infragistics.Win.UltraWinToolbars.StateButtonTool
+    Private _ToolbarLabel As Global.Infragistics.Win.UltraWinToolbars.LabelTool
+    Private _pinButton As Global.Infragistics.Win.UltraWinToolbars.StateButtonTool
     Private _subHelpTopic As String
     Private _RetractedCategories As Dictionary(Of Type, List(Of String))
-    Private _PropertyEditors As Dictionary(Of Infragistics.Win.UltraWinTree.UltraTreeNode, List(Of Object))
+    Private _PropertyEditors As Dictionary(Of Global.Infragistics.Win.UltraWinTree.UltraTreeNode, List(Of Object))
 
 #Region " Windows Form Designer generated code "
 
@@ -35,24 +35,24 @@ Partial Class PropertiesGrid
     'Do not modify it using the code editor.
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim Appearance1 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
-        Dim OptionSet1 As Infragistics.Win.UltraWinToolbars.OptionSet = New Infragistics.Win.UltraWinToolbars.OptionSet("Main")
-        Dim UltraToolbar1 As Infragistics.Win.UltraWinToolbars.UltraToolbar = New Infragistics.Win.UltraWinToolbars.UltraToolbar("UltraToolbar1")
-        Dim Appearance3 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
-        Dim Appearance4 As Infragistics.Win.Appearance = New Infragistics.Win.Appearance()
-        Me.ultraTree1 = New Infragistics.Win.UltraWinTree.UltraTree()
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top = New Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
-        Me.ultraToolbarsManager1 = New Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(Me.components)
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom = New Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left = New Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right = New Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
+        Dim Appearance1 As Global.Infragistics.Win.Appearance = New Global.Infragistics.Win.Appearance()
+        Dim OptionSet1 As Global.Infragistics.Win.UltraWinToolbars.OptionSet = New Global.Infragistics.Win.UltraWinToolbars.OptionSet("Main")
+        Dim UltraToolbar1 As Global.Infragistics.Win.UltraWinToolbars.UltraToolbar = New Global.Infragistics.Win.UltraWinToolbars.UltraToolbar("UltraToolbar1")
+        Dim Appearance3 As Global.Infragistics.Win.Appearance = New Global.Infragistics.Win.Appearance()
+        Dim Appearance4 As Global.Infragistics.Win.Appearance = New Global.Infragistics.Win.Appearance()
+        Me.ultraTree1 = New Global.Infragistics.Win.UltraWinTree.UltraTree()
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top = New Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
+        Me.ultraToolbarsManager1 = New Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsManager(Me.components)
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom = New Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left = New Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right = New Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea()
         Me.pnlDescription = New System.Windows.Forms.Panel()
-        Me.lblPropertyName = New Infragistics.Win.Misc.UltraLabel()
+        Me.lblPropertyName = New Global.Infragistics.Win.Misc.UltraLabel()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.pnlDescriptionControl = New System.Windows.Forms.Panel()
-        Me.lblDescription = New Infragistics.Win.Misc.UltraLabel()
+        Me.lblDescription = New Global.Infragistics.Win.Misc.UltraLabel()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
-        Me.UltraToolTipManager1 = New Infragistics.Win.UltraWinToolTip.UltraToolTipManager(Me.components)
+        Me.UltraToolTipManager1 = New Global.Infragistics.Win.UltraWinToolTip.UltraToolTipManager(Me.components)
         CType(Me.ultraTree1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.ultraToolbarsManager1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.pnlDescription.SuspendLayout()
@@ -66,11 +66,11 @@ Partial Class PropertiesGrid
         '
         Appearance1.BorderColor = System.Drawing.SystemColors.ActiveCaption
         Me.ultraTree1.Appearance = Appearance1
-        Me.ultraTree1.BorderStyle = Infragistics.Win.UIElementBorderStyle.None
+        Me.ultraTree1.BorderStyle = Global.Infragistics.Win.UIElementBorderStyle.None
         Me.ultraTree1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ultraTree1.Location = New System.Drawing.Point(0, 0)
         Me.ultraTree1.Name = "ultraTree1"
-        Me.ultraTree1.ScrollBounds = Infragistics.Win.UltraWinTree.ScrollBounds.ScrollToLastItem
+        Me.ultraTree1.ScrollBounds = Global.Infragistics.Win.UltraWinTree.ScrollBounds.ScrollToLastItem
         Me.ultraTree1.Size = New System.Drawing.Size(148, 163)
         Me.ultraTree1.TabIndex = 10
         '
@@ -78,7 +78,7 @@ Partial Class PropertiesGrid
         '
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top.BackColor = System.Drawing.Color.FromArgb(CType(CType(223, Byte), Integer), CType(CType(233, Byte), Integer), CType(CType(245, Byte), Integer))
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Top
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top.DockedPosition = Global.Infragistics.Win.UltraWinToolbars.DockedPosition.Top
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top.ForeColor = System.Drawing.SystemColors.ControlText
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top.Location = New System.Drawing.Point(0, 0)
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Top.Name = "_UltraTreePropertyGrid_Toolbars_Dock_Area_Top"
@@ -94,18 +94,18 @@ Partial Class PropertiesGrid
         OptionSet1.AllowAllUp = False
         Me.ultraToolbarsManager1.OptionSets.Add(OptionSet1)
         Me.ultraToolbarsManager1.ShowFullMenusDelay = 500
-        Me.ultraToolbarsManager1.Style = Infragistics.Win.UltraWinToolbars.ToolbarStyle.Office2010
+        Me.ultraToolbarsManager1.Style = Global.Infragistics.Win.UltraWinToolbars.ToolbarStyle.Office2010
         UltraToolbar1.DockedColumn = 0
         UltraToolbar1.DockedRow = 0
         UltraToolbar1.Text = "UltraToolbar1"
-        Me.ultraToolbarsManager1.Toolbars.AddRange(New Infragistics.Win.UltraWinToolbars.UltraToolbar() {UltraToolbar1})
-        Me.ultraToolbarsManager1.ToolbarSettings.AllowCustomize = Infragistics.Win.DefaultableBoolean.[False]
+        Me.ultraToolbarsManager1.Toolbars.AddRange(New Global.Infragistics.Win.UltraWinToolbars.UltraToolbar() {UltraToolbar1})
+        Me.ultraToolbarsManager1.ToolbarSettings.AllowCustomize = Global.Infragistics.Win.DefaultableBoolean.[False]
         '
         '_UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom
         '
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom.BackColor = System.Drawing.Color.FromArgb(CType(CType(223, Byte), Integer), CType(CType(233, Byte), Integer), CType(CType(245, Byte), Integer))
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Bottom
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom.DockedPosition = Global.Infragistics.Win.UltraWinToolbars.DockedPosition.Bottom
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom.ForeColor = System.Drawing.SystemColors.ControlText
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom.Location = New System.Drawing.Point(0, 261)
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom.Name = "_UltraTreePropertyGrid_Toolbars_Dock_Area_Bottom"
@@ -116,7 +116,7 @@ Partial Class PropertiesGrid
         '
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left.BackColor = System.Drawing.Color.FromArgb(CType(CType(223, Byte), Integer), CType(CType(233, Byte), Integer), CType(CType(245, Byte), Integer))
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Left
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left.DockedPosition = Global.Infragistics.Win.UltraWinToolbars.DockedPosition.Left
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left.ForeColor = System.Drawing.SystemColors.ControlText
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left.Location = New System.Drawing.Point(0, 18)
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Left.Name = "_UltraTreePropertyGrid_Toolbars_Dock_Area_Left"
@@ -127,7 +127,7 @@ Partial Class PropertiesGrid
         '
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right.AccessibleRole = System.Windows.Forms.AccessibleRole.Grouping
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right.BackColor = System.Drawing.Color.FromArgb(CType(CType(223, Byte), Integer), CType(CType(233, Byte), Integer), CType(CType(245, Byte), Integer))
-        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right.DockedPosition = Infragistics.Win.UltraWinToolbars.DockedPosition.Right
+        Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right.DockedPosition = Global.Infragistics.Win.UltraWinToolbars.DockedPosition.Right
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right.ForeColor = System.Drawing.SystemColors.ControlText
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right.Location = New System.Drawing.Point(150, 18)
         Me._UltraTreePropertyGrid_Toolbars_Dock_Area_Right.Name = "_UltraTreePropertyGrid_Toolbars_Dock_Area_Right"
@@ -207,7 +207,7 @@ Partial Class PropertiesGrid
         'UltraToolTipManager1
         '
         Me.UltraToolTipManager1.ContainingControl = Me
-        Me.UltraToolTipManager1.DisplayStyle = Infragistics.Win.ToolTipDisplayStyle.Office2007
+        Me.UltraToolTipManager1.DisplayStyle = Global.Infragistics.Win.ToolTipDisplayStyle.Office2007
         '
         'PropertiesGrid
         '
@@ -230,14 +230,14 @@ Partial Class PropertiesGrid
 
     End Sub
 
-    Friend WithEvents ultraToolbarsManager1 As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager
+    Friend WithEvents ultraToolbarsManager1 As Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsManager
     Friend WithEvents pnlDescription As System.Windows.Forms.Panel
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents lblDescription As Infragistics.Win.Misc.UltraLabel
-    Friend WithEvents lblPropertyName As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblDescription As Global.Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblPropertyName As Global.Infragistics.Win.Misc.UltraLabel
 
 #End Region
-    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Left As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
-    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Right As Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Left As Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
+    Friend WithEvents _UltraTreePropertyGrid_Toolbars_Dock_Area_Right As Global.Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea
 
 End Class

@@ -189,20 +189,20 @@ Partial Public Class PropertiesGrid
                             If _Strings.ContainsKey("True") Then TrueString = _Strings("True")
                             Dim FalseString = "False"
                             If _Strings.ContainsKey("False") Then FalseString = _Strings("False")
-                            ComboBox.Items.Add(New Infragistics.Win.ValueListItem(True, TrueString))
-                            ComboBox.Items.Add(New Infragistics.Win.ValueListItem(False, FalseString))
+                            ComboBox.Items.Add(New Global.Infragistics.Win.ValueListItem(True, TrueString))
+                            ComboBox.Items.Add(New Global.Infragistics.Win.ValueListItem(False, FalseString))
                         Else
                             For Each ComboItem As XComboItem In PropData.ComboBoxItems
-                                Dim ValueListItem As New Infragistics.Win.ValueListItem(ComboItem.Item, ComboItem.Text)
+                                Dim ValueListItem As New Global.Infragistics.Win.ValueListItem(ComboItem.Item, ComboItem.Text)
                                 If ComboItem.Image IsNot Nothing Then ValueListItem.Appearance.Image = ComboItem.Image
                                 ComboBox.Items.Add(ValueListItem)
                             Next
                         End If
                         If PropData.ComboBoxStyle = Windows.Forms.ComboBoxStyle.DropDownList Then
-                            ComboBox.DropDownStyle = CType(1, Infragistics.Win.DropDownStyle)
+                            ComboBox.DropDownStyle = CType(1, Global.Infragistics.Win.DropDownStyle)
                         Else
-                            ComboBox.DropDownStyle = CType(0, Infragistics.Win.DropDownStyle)
-                            If PropData.AutoComplete Then ComboBox.AutoCompleteMode = CType(3, Infragistics.Win.AutoCompleteMode)
+                            ComboBox.DropDownStyle = CType(0, Global.Infragistics.Win.DropDownStyle)
+                            If PropData.AutoComplete Then ComboBox.AutoCompleteMode = CType(3, Global.Infragistics.Win.AutoCompleteMode)
                         End If
                         NewNode.Cells("Value").EditorComponent = ComboBox
                         NewNode.Cells("Value").Value = PropertyValue
@@ -268,7 +268,7 @@ Partial Public Class PropertiesGrid
                     TextEditor.ButtonsRight.Add(NextButton)
                     NewNode.Expanded = True
                     NewNode.Cells("Value").EditorComponent = TextEditor
-                    NewNode.Cells("Value").Appearance.TextHAlign = CType(3, Infragistics.Win.HAlign)
+                    NewNode.Cells("Value").Appearance.TextHAlign = CType(3, Global.Infragistics.Win.HAlign)
                     ' The cell shows the position one-based while the stored index is
                     ' zero-based. Index 0 of 5 items reads "1 / 5".
                     NewNode.Cells("Value").Value = "1 / " & CountIndexedListObject(PropData.Path)

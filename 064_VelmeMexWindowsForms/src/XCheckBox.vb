@@ -181,7 +181,7 @@ Public Class XCheckBox
     End Property
 #End Region
 
-    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler
+    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler Implements XControls.ILocalizable.RightClick
     Private Sub _CheckBox_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles _CheckBox.MouseUp
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             RaiseEvent RightClick(Me, Nothing)

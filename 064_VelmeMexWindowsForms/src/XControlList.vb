@@ -92,7 +92,7 @@ Public Class XControlList
                     If X.IsBound Then AddHandler X.ChangedData, AddressOf XControlChangedData
                     X.Panel = parent
                     _Controls.Add(X)
-                Case c.GetType = GetType(Infragistics.Win.UltraWinEditors.UltraTrackBar)
+                Case c.GetType = GetType(Global.Infragistics.Win.UltraWinEditors.UltraTrackBar)
                     Dim X As New XTrackBar(c)
                     If X.IsBound Then AddHandler X.ChangedData, AddressOf XControlChangedData
                     X.Panel = parent
@@ -143,7 +143,7 @@ Public Class XControlList
                     If X.IsBound Then AddHandler X.ChangedData, AddressOf XControlChangedData
                     X.Panel = parent
                     _Controls.Add(X)
-                Case c.GetType = GetType(Infragistics.Win.UltraWinGrid.UltraGrid)
+                Case c.GetType = GetType(Global.Infragistics.Win.UltraWinGrid.UltraGrid)
                     ' Do nothing - is handled by the grid
                 Case c.GetType = GetType(PictureBox)
                     Dim X As New XPicture(c)
@@ -154,7 +154,7 @@ Public Class XControlList
                     If X.IsBound Then AddHandler X.ChangedData, AddressOf XControlChangedData
                     X.Panel = parent
                     _Controls.Add(X)
-                Case c.GetType = GetType(Infragistics.Win.UltraWinTabControl.UltraTabPageControl)
+                Case c.GetType = GetType(Global.Infragistics.Win.UltraWinTabControl.UltraTabPageControl)
                     Dim X As New XUltraTabPage(c, Translations, _resourceManager)
                     X.Panel = parent
                     _Controls.Add(X)
@@ -248,7 +248,7 @@ Public Class XControlList
         For Each c As XControl In _Controls
             ' Controls always receive the language in lower case, matching how translation keys
             ' are looked up.
-            If TypeOf c Is ILocalizable Then CType(c, ILocalizable).Localize(_CurrentLanguage.ToLowerInvariant)
+            If TypeOf c Is XControls.ILocalizable Then CType(c, XControls.ILocalizable).Localize(_CurrentLanguage.ToLowerInvariant)
         Next
     End Sub
     Public Property CurrentUnits As Dictionary(Of Integer, String)

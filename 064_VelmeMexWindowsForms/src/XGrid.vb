@@ -17,7 +17,7 @@ Partial Public Class XGrid
     Implements IUIElementDrawFilter
 
     Public Event ChangedData As IEdits.ChangedDataEventHandler
-    Public Event RightClick As RightClickEventHandler
+    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler
 
     Public Delegate Sub GridDragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs)
 

@@ -26,7 +26,7 @@ Public Class XLabel
   Private _Translations As Dictionary(Of String, Dictionary(Of String, String))
   Private _resourceManager As ResourceManager
 
-  Event RightClick As XControls.ILocalizable.RightClickEventHandler
+  Event RightClick As XControls.ILocalizable.RightClickEventHandler Implements XControls.ILocalizable.RightClick
 
   Public Sub New(Label As Label, Translations As Dictionary(Of String, Dictionary(Of String, String)), resourceManager As ResourceManager)
     _Label = Label

@@ -8,9 +8,9 @@ Imports VelmeMex.WindowsForms.XControls
 ''' </summary>
 Public Class XOtherControl
     Inherits XControl
-    Implements ILocalizable
+    Implements XControls.ILocalizable
 
-    Public Event RightClick As ILocalizable.RightClickEventHandler
+    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler Implements XControls.ILocalizable.RightClick
 
     Private WithEvents _Control As Control
 
@@ -25,7 +25,7 @@ Public Class XOtherControl
 
     End Sub
 
-    Public Sub Localize(Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements XControls.ILocalizable.Localize
         ' Controls whose name contains "symbol" or "unit", in any case, keep their text in
         ' every language.
         If _Control.Name.ToLowerInvariant.Contains("symbol") OrElse _Control.Name.ToLowerInvariant.Contains("unit") Then Return

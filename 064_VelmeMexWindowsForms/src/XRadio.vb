@@ -11,7 +11,7 @@ Public Class XRadio
     Inherits XControl
     Implements IBoundable
     Implements IEdits
-    Implements ILocalizable
+    Implements XControls.ILocalizable
 
     Private _Radios As Dictionary(Of Integer, RadioButton)
     Private _DataObjects As List(Of Object)
@@ -84,7 +84,7 @@ Public Class XRadio
         End Set
     End Property
 
-    Sub Localize(Language As String) Implements ILocalizable.Localize
+    Sub Localize(Language As String) Implements XControls.ILocalizable.Localize
         For Each kvp In _Radios
             'Εδώ δεν αλλάζουμε τιμή στα RadioButtons των (μ, cm, m, Km, in, ft, yrd) 
             If kvp.Value.Name.ToLowerInvariant.StartsWith("optsymbol") Or kvp.Value.Name.ToLowerInvariant.StartsWith("optunit") Then
@@ -245,6 +245,6 @@ Public Class XRadio
 
     Public Event ChangedData As IEdits.ChangedDataEventHandler
 
-    Public Event RightClick As ILocalizable.RightClickEventHandler
+    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler Implements XControls.ILocalizable.RightClick
 
 End Class

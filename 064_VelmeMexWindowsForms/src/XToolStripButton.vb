@@ -5,7 +5,7 @@ Imports VelmeMex.WindowsForms.XControls
 ''' </summary>
 Public Class XToolStripButton
     Inherits XControl
-    Implements ILocalizable
+    Implements XControls.ILocalizable
 
     Private WithEvents _ToolStripButton As ToolStripButton
     Private _Translations As Dictionary(Of String, Dictionary(Of String, String))
@@ -17,7 +17,7 @@ Public Class XToolStripButton
         _resourceManager = resourceManager
     End Sub
 
-    Sub Localize(Language As String) Implements ILocalizable.Localize
+    Sub Localize(Language As String) Implements XControls.ILocalizable.Localize
         ' A per-language entry wins over the resources. An unknown resource name gives Nothing and
         ' blanks the caption.
         If _Translations.ContainsKey(Language.ToLowerInvariant) AndAlso _Translations(Language.ToLowerInvariant).ContainsKey(_ToolStripButton.Name) Then
@@ -36,7 +36,7 @@ Public Class XToolStripButton
         End Get
     End Property
 
-    Public Event RightClick As ILocalizable.RightClickEventHandler
+    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler Implements XControls.ILocalizable.RightClick
 
     Private Sub _ToolStripButton_MouseUp(sender As Object, e As MouseEventArgs) Handles _ToolStripButton.MouseUp
         If e.Button = MouseButtons.Right Then

@@ -35,7 +35,7 @@ Public Class XToolStripMenuItem
         End If
     End Sub
 
-    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler
+    Public Event RightClick As XControls.ILocalizable.RightClickEventHandler Implements XControls.ILocalizable.RightClick
 
     Public Overrides ReadOnly Property Control As System.Windows.Forms.Control
         Get

@@ -16,12 +16,13 @@ namespace Infragistics.Win.UltraWinToolbars
     public enum RibbonToolSize { Default, ImageOnly, Normal, Large }
     public enum ToolDisplayStyle { Default, DefaultForToolType, ImageOnlyOnToolbars, ImageAndText, TextOnlyAlways, TextOnlyInMenus }
     public enum ToolbarStyle { Default, Office2000, OfficeXP, Office2003, VisualStudio2005, Office2007, Office2010, Office2013, WindowsVista, ScenicRibbon }
-    public enum RibbonGroupLayoutAlignment { Default, Near, Center, Far }
+    public enum RibbonGroupLayoutAlignment { Default, Near, Center, Far, Top, Bottom }
     public enum RibbonGroupLayoutDirection { Default, Horizontal, Vertical }
     public enum DropDownArrowStyle { Default, None, Standard, Segmented, SegmentedStateButton }
     public enum MenuDisplayStyle { Default, DisplayCheckmark, DisplayToolImage }
     public enum FormDisplayStyle { Default, Standard, RoundedFixed, RoundedSizable, StandardForm }
     public enum GalleryToolItemSize { Default, Small, Medium, Large }
+    public enum ItemStyle { Default, Image, Text, ImageAndText }
     public enum GalleryItemTextPosition { Default, None, Bottom, Right }
     public enum ToolbarsManagerStyle { Default }
     public enum ColorSelection { Default }
@@ -46,8 +47,8 @@ namespace Infragistics.Win.UltraWinToolbars
         public bool Enabled { get { return _enabled; } set { _enabled = value; _tool.Changed(); } }
         bool _visible = true;
         public bool Visible { get { return _visible; } set { _visible = value; _tool.Changed(); } }
-        public Appearance AppearancesSmall { get; } = new AppearancesHolder();
-        public Appearance AppearancesLarge { get; } = new AppearancesHolder();
+        public AppearancesHolder AppearancesSmall { get; } = new AppearancesHolder();
+        public AppearancesHolder AppearancesLarge { get; } = new AppearancesHolder();
         public string ToolTipText { get; set; }
         public string ToolTipTitle { get; set; }
         public string ToolTipTextFormatted { get; set; }
@@ -99,9 +100,10 @@ namespace Infragistics.Win.UltraWinToolbars
         public DefaultableBoolean Visible { get; set; }
         public int Width { get; set; }
         public int MinimumWidth { get; set; }
-        public Appearance AppearancesSmall { get; } = new AppearancesHolder();
-        public Appearance AppearancesLarge { get; } = new AppearancesHolder();
+        public AppearancesHolder AppearancesSmall { get; } = new AppearancesHolder();
+        public AppearancesHolder AppearancesLarge { get; } = new AppearancesHolder();
         public ToolDisplayStyle DisplayStyle { get; set; }
+        public string ButtonGroup { get; set; }
         public string ToolTipText { get; set; }
         public bool Spring { get; set; }
         public bool IsFirstInGroupOnRibbon { get; set; }
@@ -133,7 +135,9 @@ namespace Infragistics.Win.UltraWinToolbars
         public string CaptionResolved { get { return InstanceProps.Caption ?? SharedProps.Caption; } }
         public Image CustomizedImage { get { return SharedProps.CustomizedImage; } set { SharedProps.CustomizedImage = value; } }
         public ToolBase RootTool { get { return ToolbarsManager?.Tools.FirstOrDefault(t => t.Key == Key) ?? this; } }
-        public bool IsActiveTool { get; internal set; }
+        public bool IsActiveTool { get; set; }
+        /// <summary>The control a control-container tool hosts (null for other tools).</summary>
+        public virtual Control Control { get; set; }
         public UIElement UIElement { get { return new UIElement { Context = this }; } }
         public UIElement UIElementRibbon2 { get { return UIElement; } }
         internal virtual ToolBase CloneFor(object owner)
@@ -184,7 +188,10 @@ namespace Infragistics.Win.UltraWinToolbars
         public string Key { get; set; }
         public bool AllowAllUp { get; set; } = true;
         public ToolBase SelectedTool { get; set; }
-        public List<ToolBase> Tools { get; } = new List<ToolBase>();
+        ToolsCollection _tools;
+        /// <summary>The state buttons of the set (AddTool joins a root state button by key).</summary>
+        public ToolsCollection Tools { get { return _tools ?? (_tools = new ToolsCollection(this)); } }
+        internal UltraToolbarsManager Manager { get; set; }
     }
     public class OptionSetsCollection : IEnumerable<OptionSet>
     {
@@ -192,11 +199,15 @@ namespace Infragistics.Win.UltraWinToolbars
         public int Count { get { return _sets.Count; } }
         public OptionSet this[int i] { get { return _sets[i]; } }
         public OptionSet this[string key] { get { return _sets.FirstOrDefault(s => s.Key == key); } }
+        internal UltraToolbarsManager Manager;
         public OptionSet Add(string key) { return Add(new OptionSet(key)); }
         public OptionSet Add(string key, bool allowAllUp) { return Add(new OptionSet(key, allowAllUp)); }
-        public OptionSet Add(OptionSet set) { _sets.Add(set); return set; }
-        public void AddRange(OptionSet[] sets) { _sets.AddRange(sets); }
+        public OptionSet Add(bool allowAllUp, string key) { return Add(new OptionSet(key, allowAllUp)); }
+        public OptionSet Add(OptionSet set) { set.Manager = Manager; _sets.Add(set); return set; }
+        public void AddRange(OptionSet[] sets) { foreach (var s in sets) Add(s); }
         public bool Exists(string key) { return this[key] != null; }
+        public int IndexOf(string key) { return _sets.FindIndex(s => s.Key == key); }
+        public int IndexOf(OptionSet set) { return _sets.IndexOf(set); }
         public IEnumerator<OptionSet> GetEnumerator() { return _sets.GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return _sets.GetEnumerator(); }
     }
@@ -219,6 +230,8 @@ namespace Infragistics.Win.UltraWinToolbars
     public class PopupMenuTool : PopupToolBase
     {
         public PopupMenuTool(string key) : base(key) { }
+        /// <summary>A segmented menu button can stay pressed.</summary>
+        public bool Checked { get; set; }
         public PopupMenuSettings Settings { get; } = new PopupMenuSettings();
         public bool AllowTearaway { get; set; }
         public bool ShowSideStrip { get; set; }
@@ -277,13 +290,11 @@ namespace Infragistics.Win.UltraWinToolbars
     public class ControlContainerTool : ToolBase
     {
         public ControlContainerTool(string key) : base(key) { }
-        public Control Control { get; set; }
         internal override ToolBase CloneFor(object owner) { return this; }
     }
     public class PopupControlContainerTool : PopupToolBase
     {
         public PopupControlContainerTool(string key) : base(key) { }
-        public Control Control { get; set; }
         public object PopupControlContainer { get; set; }
     }
 
@@ -324,6 +335,7 @@ namespace Infragistics.Win.UltraWinToolbars
         public bool Visible { get; set; } = true;
         public GalleryToolItemSettings Settings { get; } = new GalleryToolItemSettings();
         public string ToolTipText { get; set; }
+        public string ToolTipTitle { get; set; }
         public override string ToString() { return Title ?? Key; }
     }
     public class GalleryToolItemSettings
@@ -375,7 +387,12 @@ namespace Infragistics.Win.UltraWinToolbars
     /// <summary>A gallery of items shown in a drop-down.</summary>
     public class PopupGalleryTool : ToolBase
     {
-        public PopupGalleryTool(string key) : base(key) { }
+        public PopupGalleryTool(string key) : base(key) { Tools = new ToolsCollection(this); }
+        /// <summary>Tools shown under the gallery's items in its drop-down.</summary>
+        public ToolsCollection Tools { get; }
+        public ItemStyle ItemStyle { get; set; }
+        public bool ShowPreviewInRibbon { get; set; }
+        public int PreferredDropDownColumns { get; set; }
         public GalleryToolItemCollection Items { get; } = new GalleryToolItemCollection();
         public GalleryToolItemGroupCollection Groups { get; } = new GalleryToolItemGroupCollection();
         GalleryToolItem _selected;
@@ -398,7 +415,31 @@ namespace Infragistics.Win.UltraWinToolbars
 
     public class MdiWindowListTool : ToolBase { public MdiWindowListTool(string key) : base(key) { } }
     public class FontListTool : ComboBoxTool { public FontListTool(string key) : base(key) { } }
-    public class ListTool : ToolBase { public ListTool(string key) : base(key) { } public List<string> ListToolItems { get; } = new List<string>(); }
+    /// <summary>A list of items shown as menu entries; clicking one raises ToolClick with it.</summary>
+    public class ListTool : ToolBase
+    {
+        public ListTool(string key) : base(key) { }
+        public ListToolItemsCollection ListToolItems { get; } = new ListToolItemsCollection();
+        public bool DisplayCheckmark { get; set; } = true;
+        public int SelectedItemIndex { get; set; } = -1;
+    }
+    public class ListToolItem
+    {
+        public ListToolItem(string key, string text) { Key = key; Text = text; }
+        public string Key { get; set; }
+        public string Text { get; set; }
+        public object Value { get; set; }
+        public object Tag { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
+        public override string ToString() { return Text; }
+    }
+    public class ListToolItemsCollection : List<ListToolItem>
+    {
+        public ListToolItem this[string key] { get { return Find(i => i.Key == key); } }
+        public ListToolItem Add(string key, string text) { var i = new ListToolItem(key, text); Add(i); return i; }
+        public ListToolItem Add(string key, string text, bool _) { return Add(key, text); }
+        public bool Exists(string key) { return this[key] != null; }
+    }
     public class ProgressBarTool : ToolBase { public ProgressBarTool(string key) : base(key) { } public int Value { get; set; } public int Maximum { get; set; } = 100; public int Minimum { get; set; } }
     public class MaskedEditTool : TextBoxTool { public MaskedEditTool(string key) : base(key) { } }
 
@@ -419,6 +460,7 @@ namespace Infragistics.Win.UltraWinToolbars
                     case RibbonGroup g: return g.Tab?.Ribbon?.Manager;
                     case ToolBase tb: return tb.ToolbarsManager;
                     case ToolAreaInfo a: return a.Manager;
+                    case OptionSet os: return os.Manager;
                     default: return null;
                 }
             }
@@ -461,6 +503,12 @@ namespace Infragistics.Win.UltraWinToolbars
             var m = Manager;
             var root = m?.Tools.FirstOrDefault(t => t.Key == key);
             if (root == null) throw new ArgumentException("No root tool with key " + key);
+            if (_owner is OptionSet set)
+            {
+                if (root is StateButtonTool sbt) sbt.OptionSetKey = set.Key;
+                _tools.Add(root);
+                return root;
+            }
             var inst = root.CloneFor(_owner);
             inst.ToolbarsManager = m;
             _tools.Insert(Math.Min(index, _tools.Count), inst);
@@ -575,6 +623,8 @@ namespace Infragistics.Win.UltraWinToolbars
         public int Index { get { return Tab == null ? -1 : Tab.Groups.IndexOf(this); } }
         public string KeyTip { get; set; }
         public bool IsCollapsed { get { return false; } }
+        /// <summary>The key of the tool the group's dialog launcher button clicks.</summary>
+        public string DialogBoxLauncherKey { get; set; }
     }
     public class RibbonGroupSettings
     {
@@ -631,6 +681,8 @@ namespace Infragistics.Win.UltraWinToolbars
         public bool Visible { get { return _visible; } set { _visible = value; Ribbon?.Manager?.Changed(); } }
         public object Tag { get; set; }
         public ContextualTabGroup ContextualTabGroup { get; set; }
+        /// <summary>Puts the tab in the ribbon's contextual tab group with this key.</summary>
+        public string ContextualTabGroupKey { get { return ContextualTabGroup?.Key; } set { ContextualTabGroup = value == null ? null : Ribbon?.ContextualTabGroups[value]; Ribbon?.Manager?.Changed(); } }
         public Ribbon Ribbon { get; internal set; }
         public int Index { get { return Ribbon == null ? -1 : Ribbon.Tabs.IndexOf(this); } }
         public RibbonTabSettings Settings { get; } = new RibbonTabSettings();
@@ -719,6 +771,7 @@ namespace Infragistics.Win.UltraWinToolbars
         internal ToolAreaInfo(UltraToolbarsManager m) { Manager = m; Tools = new ToolsCollection(this); }
         internal UltraToolbarsManager Manager { get; }
         public ToolsCollection Tools { get; }
+        public ToolsCollection NonInheritedTools { get { return Tools; } }
         public ToolbarSettings Settings { get; } = new ToolbarSettings();
         public Appearance Appearance { get; set; } = new Appearance();
     }
@@ -739,8 +792,10 @@ namespace Infragistics.Win.UltraWinToolbars
         internal Ribbon(UltraToolbarsManager m)
         {
             Manager = m; Tabs = new RibbonTabCollection(this); ContextualTabGroups = new ContextualTabGroupsCollection(this);
-            ApplicationMenu = new ApplicationMenu(m); QuickAccessToolbar = new ToolAreaInfo(m);
+            ApplicationMenu = new ApplicationMenu(m); QuickAccessToolbar = new ToolAreaInfo(m); TabItemToolbar = new ToolAreaInfo(m);
         }
+        /// <summary>Tools shown to the right of the ribbon's tab headers.</summary>
+        public ToolAreaInfo TabItemToolbar { get; }
         public UltraToolbarsManager Manager { get; }
         public RibbonTabCollection Tabs { get; }
         public ContextualTabGroupsCollection ContextualTabGroups { get; }
@@ -813,6 +868,7 @@ namespace Infragistics.Win.UltraWinToolbars
     {
         public GalleryToolItemEventArgs(PopupGalleryTool tool, GalleryToolItem item) { Tool = tool; Item = item; }
         public PopupGalleryTool Tool { get; }
+        public PopupGalleryTool GalleryTool { get { return Tool; } }
         public GalleryToolItem Item { get; }
         public ToolBase Tool2 { get { return Tool; } }
     }
@@ -841,7 +897,12 @@ namespace Infragistics.Win.UltraWinToolbars
         internal readonly List<UltraToolbarsDockArea> DockAreas = new List<UltraToolbarsDockArea>();
         bool _initializing;
 
-        public UltraToolbarsManager() { Tools = new RootToolsCollection(this); Toolbars = new UltraToolbarsCollection(this); Ribbon = new Ribbon(this); }
+        public UltraToolbarsManager() { Tools = new RootToolsCollection(this); Toolbars = new UltraToolbarsCollection(this); Ribbon = new Ribbon(this); OptionSets.Manager = this; }
+        public bool Office2007UICompatibility { get; set; } = true;
+        int _updates;
+        /// <summary>Holds back the screen's rebuild until EndUpdate.</summary>
+        public void BeginUpdate() { _updates++; }
+        public void EndUpdate() { if (_updates > 0) _updates--; if (_updates == 0) Changed(); }
         public UltraToolbarsManager(IContainer container) : this() { container?.Add(this); }
 
         public RootToolsCollection Tools { get; }
@@ -962,7 +1023,7 @@ namespace Infragistics.Win.UltraWinToolbars
 
         internal void Changed()
         {
-            if (_initializing) return;
+            if (_initializing || _updates > 0) return;
             foreach (var d in DockAreas) d.Rebuild();
         }
         public void BeginInit() { _initializing = true; }

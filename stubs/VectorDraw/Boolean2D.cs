@@ -110,7 +110,7 @@ namespace VectorDraw.Professional.Internal
         /// the lowest slab up and, inside a slab, from left to right. Trapezoids whose sides run on
         /// into the slab above are merged with the trapezoid there.
         /// </summary>
-        internal static List<Trap> Trapezoids(List<gPoint> a, List<gPoint> b, int mode)
+        internal static List<Trap> Trapezoids(List<gPoint> a, List<gPoint> b, int mode, bool merge = true)
         {
             var ea = Edges(a); var eb = Edges(b);
             var ys = SlabYs(a, b, ea, eb);
@@ -133,7 +133,7 @@ namespace VectorDraw.Professional.Internal
                     t.XRT = right.HasValue ? right.Value.XAt(yt) : iv[1];
                     if (t.XRB - t.XLB < Eps && t.XRT - t.XLT < Eps) continue;
                     // merge with a trapezoid ending where this one starts, when both sides continue straight
-                    Trap below = open.FirstOrDefault(o => Math.Abs(o.YT - yb) < Eps && Math.Abs(o.XLT - t.XLB) < Eps && Math.Abs(o.XRT - t.XRB) < Eps
+                    Trap below = !merge ? null : open.FirstOrDefault(o => Math.Abs(o.YT - yb) < Eps && Math.Abs(o.XLT - t.XLB) < Eps && Math.Abs(o.XRT - t.XRB) < Eps
                         && Collinear(o.XLB, o.YB, o.XLT, o.YT, t.XLT, t.YT) && Collinear(o.XRB, o.YB, o.XRT, o.YT, t.XRT, t.YT));
                     if (below != null)
                     {
@@ -168,6 +168,53 @@ namespace VectorDraw.Professional.Internal
                 if (d < bd) { bd = d; best = e; }
             }
             return bd < 1e-6 ? best : null;
+        }
+
+        /// <summary>
+        /// The pieces of (a op b) as closed counter-clockwise rings (first point repeated). The
+        /// result is cut by horizontal lines through the vertexes of b that lie strictly within
+        /// a's height; the pieces are listed from the lowest band up and, in a band, from left to
+        /// right. Each ring starts at its lowest, leftmost vertex.
+        /// </summary>
+        internal static List<List<gPoint>> Pieces(List<gPoint> a, List<gPoint> b, int mode, double z)
+        {
+            double minA = a.Min(p => p.y), maxA = a.Max(p => p.y);
+            var cuts = b.Select(p => p.y).Where(y => y > minA + Eps && y < maxA - Eps).Distinct().OrderBy(y => y).ToList();
+            var bounds = new List<double> { double.MinValue };
+            bounds.AddRange(cuts);
+            bounds.Add(double.MaxValue);
+            var traps = Trapezoids(a, b, mode, false);
+            var res = new List<List<gPoint>>();
+            for (int k = 0; k + 1 < bounds.Count; k++)
+            {
+                var band = traps.Where(t => t.YB >= bounds[k] - Eps && t.YT <= bounds[k + 1] + Eps).ToList();
+                var comps = new List<List<Trap>>();
+                foreach (var t in band)
+                {
+                    var touching = comps.Where(c => c.Any(o => Touch(o, t))).ToList();
+                    var merged = new List<Trap> { t };
+                    foreach (var c in touching) { merged.AddRange(c); comps.Remove(c); }
+                    comps.Add(merged);
+                }
+                foreach (var comp in comps.OrderBy(c => c.Min(t => Math.Min(t.XLB, t.XLT))))
+                {
+                    foreach (var loop in Outlines(comp, z))
+                    {
+                        if (SignedArea(loop) <= 0) continue; // holes cannot be given as one ring
+                        var ring = loop;
+                        ring.Add(new gPoint(ring[0]));
+                        res.Add(ring);
+                    }
+                }
+            }
+            return res;
+        }
+
+        private static bool Touch(Trap a, Trap b)
+        {
+            if (Math.Abs(a.YT - b.YB) < Eps) return Math.Min(a.XRT, b.XRB) - Math.Max(a.XLT, b.XLB) > Eps;
+            if (Math.Abs(b.YT - a.YB) < Eps) return Math.Min(b.XRT, a.XRB) - Math.Max(b.XLT, a.XLB) > Eps;
+            return false;
         }
 
         /// <summary>The trapezoid as a closed counter-clockwise ring: left-bottom, right-bottom, right-top, left-top, left-bottom.</summary>

@@ -174,9 +174,10 @@ namespace VectorDraw.Professional.vdFigures
 
         /// <summary>
         /// Region operation between this closed outline and <paramref name="other"/>, worked in this
-        /// polyline's plane. Subtraction and intersection give the result split into slab
-        /// trapezoids (from the bottom up, left to right, each counter-clockwise), each closed with its first point
-        /// repeated; union gives its outlines. Outlines that are not in one plane give no curves.
+        /// polyline's plane. Subtraction and intersection give the result's pieces, cut by
+        /// horizontal lines (in that plane) through the other outline's vertexes (see
+        /// Boolean2D.Pieces), each closed with its first point repeated; union gives its
+        /// outlines. Outlines that are not in one plane give no curves.
         /// </summary>
         public vdCurves Combine(vdPolyline other, CombineMode mode)
         {
@@ -190,10 +191,9 @@ namespace VectorDraw.Professional.vdFigures
             double tol = 1e-6 * Math.Max(1, a.Concat(b).Max(p => Math.Max(Math.Abs(p.x), Math.Abs(p.y))));
             if (a.Any(p => Math.Abs(p.z - z) > tol) || b.Any(p => Math.Abs(p.z - z) > tol)) return res;
 
-            var traps = Boolean2D.Trapezoids(a, b, (int)mode);
             var rings = mode == CombineMode.Union
-                ? Boolean2D.Outlines(traps, z).Select(l => { var r = new List<gPoint>(l); r.Add(new gPoint(l[0])); return r; }).ToList()
-                : traps.Select(t => Boolean2D.Ring(t, z)).ToList();
+                ? Boolean2D.Outlines(Boolean2D.Trapezoids(a, b, 3), z).Select(l => { var r = new List<gPoint>(l); r.Add(new gPoint(l[0])); return r; }).ToList()
+                : Boolean2D.Pieces(a, b, (int)mode, z);
             foreach (var ring in rings)
             {
                 var pl = new vdPolyline();

@@ -22,11 +22,11 @@ Public Class VB6LibConverter
     ''' <remarks>
     ''' Each version of the application uses a definite library version. When opening an older or newer library if will be automatically converted to the required version...
     ''' </remarks>
-    Private Shared Function SupportedVersion() As Version
+    Private Shared Function SupportedVersion() As System.Version
         ' Only TiTool has a supported version (11.0). Every other application gets Nothing.
         Select Case Applications.Application.Current.Id
             Case Applications.IDs.TiTool
-                Return New Version(11, 0)
+                Return New System.Version(11, 0)
         End Select
 
         Return Nothing

@@ -21,9 +21,9 @@ Public Class LibraryFilesTests
                 Return "LibrariesTests"
             End Get
         End Property
-        Public Overrides ReadOnly Property ProjectSchemaVersion As Version
+        Public Overrides ReadOnly Property ProjectSchemaVersion As System.Version
             Get
-                Return New Version(1, 0)
+                Return New System.Version(1, 0)
             End Get
         End Property
         Public Overrides ReadOnly Property ProjectTemplateFile As String
@@ -41,9 +41,9 @@ Public Class LibraryFilesTests
                 Return New List(Of String) From {"tst"}
             End Get
         End Property
-        Public Overrides ReadOnly Property Version As Version
+        Public Overrides ReadOnly Property Version As System.Version
             Get
-                Return New Version(1, 2, 3, 4)
+                Return New System.Version(1, 2, 3, 4)
             End Get
         End Property
         Public Overrides Function GetAppSpecificTypeNameReplacements() As Dictionary(Of String, String)
@@ -86,18 +86,18 @@ Public Class LibraryFilesTests
     <TestMethod()>
     Public Sub SavesOpensBacksUpAndImports()
         Applications.Application.SetInstance(New TestApplication())
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "velmemex_notes_test.lib")
-        Dim backup As String = Applications.Application.Current.Folders.GetAppDataFolder(IO.Path.Combine("Backup", "velmemex_notes_test.lib"))
-        If IO.File.Exists(file) Then IO.File.Delete(file)
-        If IO.File.Exists(backup) Then IO.File.Delete(backup)
+        Dim file As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "velmemex_notes_test.lib")
+        Dim backup As String = Applications.Application.Current.Folders.GetAppDataFolder(System.IO.Path.Combine("Backup", "velmemex_notes_test.lib"))
+        If System.IO.File.Exists(file) Then System.IO.File.Delete(file)
+        If System.IO.File.Exists(backup) Then System.IO.File.Delete(backup)
 
         Dim lib1 As New NotesLibrary With {.Note = "first", .Filename = file}
         lib1.Save()
-        Assert.IsFalse(IO.File.Exists(backup))
+        Assert.IsFalse(System.IO.File.Exists(backup))
         lib1.Note = "second"
         lib1.Save()
-        Assert.IsTrue(IO.File.Exists(backup))
-        StringAssert.Contains(IO.File.ReadAllText(backup), "first")
+        Assert.IsTrue(System.IO.File.Exists(backup))
+        StringAssert.Contains(System.IO.File.ReadAllText(backup), "first")
 
         Dim lib2 As New NotesLibrary With {.Filename = file}
         ObjectLibrary.Open(lib2)

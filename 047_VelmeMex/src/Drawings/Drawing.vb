@@ -5,6 +5,7 @@ Imports VectorDraw.Professional.Components
 Imports VectorDraw.Professional.vdObjects
 
 Namespace Drawings
+Partial Public Class DrawingsFolder
 Public Class Drawing
   Implements ISerializable, INeedsInitialization
 
@@ -72,5 +73,6 @@ Public Class Drawing
       ms.Close()
     End Set
   End Property
+End Class
 End Class
 End Namespace

@@ -215,7 +215,15 @@ Public Class FiguresGroup
       Next
     End If
   End Sub
-  Default Public ReadOnly Property GetFigures(Optional Recursive As Boolean = True) As IList(Of vdFigure)
+  ''' <summary>
+  ''' Me(Recursive) reads GetFigures(Recursive); a default property needs a required parameter.
+  ''' </summary>
+  Default Public ReadOnly Property Item(Recursive As Boolean) As IList(Of vdFigure)
+    Get
+      Return GetFigures(Recursive)
+    End Get
+  End Property
+  Public ReadOnly Property GetFigures(Optional Recursive As Boolean = True) As IList(Of vdFigure)
     Get
       Dim ret As New List(Of vdFigure)
       ret.AddRange(_Figures)

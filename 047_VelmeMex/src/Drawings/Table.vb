@@ -340,7 +340,7 @@ Public Class Table
         Private _textHeight As Double
         Private _multiText As Boolean
         Private _padding As Double = 0.5
-        Private _contentBoundingBox As Box
+        Private _contentBoundingBox As Geometry.Box
         Private _figures As vdFigure()
 
         Public Sub New()
@@ -420,7 +420,7 @@ Public Class Table
             End Set
         End Property
 
-        Public ReadOnly Property ContentBoundingBox As Box
+        Public ReadOnly Property ContentBoundingBox As Geometry.Box
             Get
                 Return _contentBoundingBox
             End Get

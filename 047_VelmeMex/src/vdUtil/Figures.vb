@@ -86,7 +86,7 @@ Public Class Figures
     End Function
 
 
-    Public Shared Function GetFigures(assembly As Reflection.Assembly, resourceName As String) As IEnumerable(Of vd.vdPrimaries.vdFigure)
+    Public Shared Function GetFigures(assembly As System.Reflection.Assembly, resourceName As String) As IEnumerable(Of vd.vdPrimaries.vdFigure)
         Dim memoryStream = New IO.MemoryStream()
         ' resourceName must match a manifest resource name exactly. An unknown name gives Nothing,
         ' and CopyTo then throws.

@@ -15,7 +15,7 @@ Namespace vdUtil
         ''' Collects the figures into one vdSelection so a single box covers all of them together.
         ''' </summary>
         <Extension>
-        Public Function GetBoundingBox(figures As IEnumerable(Of vdFigure)) As Box
+        Public Function GetBoundingBox(figures As IEnumerable(Of vdFigure)) As Geometry.Box
             Dim sel As New vdSelection
             For Each fig In figures
                 sel.AddItem(fig)
@@ -39,13 +39,13 @@ Namespace vdUtil
         ''' sequence must yield the same figures both times.
         ''' </summary>
         <Extension>
-        Public Function PlaceInside(figures As IEnumerable(Of vdFigure), box As Box, placement As Box.Placement, Optional padding As Padding = Nothing) As Box
+        Public Function PlaceInside(figures As IEnumerable(Of vdFigure), box As Geometry.Box, placement As Geometry.Box.Placement, Optional padding As Padding = Nothing) As Geometry.Box
             vdUtil.Figures.PlaceInside(figures, box, placement, padding)
             Return vdUtil.Figures.GetBoundingBox(figures)
         End Function
 
         <Extension>
-        Public Function PlaceBelow(figures As IEnumerable(Of vdFigure), box As Box, Optional margin As Margin = Nothing) As Box
+        Public Function PlaceBelow(figures As IEnumerable(Of vdFigure), box As Geometry.Box, Optional margin As Margin = Nothing) As Geometry.Box
             vdUtil.Figures.PlaceBelow(figures, box, margin)
             Return vdUtil.Figures.GetBoundingBox(figures)
         End Function
@@ -54,14 +54,14 @@ Namespace vdUtil
         ''' The reference box is taken from otherFigures before any figure moves.
         ''' </summary>
         <Extension>
-        Public Function PlaceBelow(figures As IEnumerable(Of vdFigure), otherFigures As IEnumerable(Of vdFigure), Optional margin As Margin = Nothing) As Box
+        Public Function PlaceBelow(figures As IEnumerable(Of vdFigure), otherFigures As IEnumerable(Of vdFigure), Optional margin As Margin = Nothing) As Geometry.Box
             Dim box = vdUtil.Figures.GetBoundingBox(otherFigures)
             vdUtil.Figures.PlaceBelow(figures, box, margin)
             Return vdUtil.Figures.GetBoundingBox(figures)
         End Function
 
         <Extension>
-        Public Function Scale(figures As IEnumerable(Of vdFigure), scaleFactor As Double) As Box
+        Public Function Scale(figures As IEnumerable(Of vdFigure), scaleFactor As Double) As Geometry.Box
             vdUtil.Figures.Scale(figures, scaleFactor)
             Return vdUtil.Figures.GetBoundingBox(figures)
         End Function

@@ -1,10 +1,28 @@
 using System.Collections.Generic;
+using System.Data;
 using System.Linq;
 
 namespace VelmeMex.TSystem.Collections
 {
   public class Utils
   {
+    /// <summary>
+    /// A table of strings as a DataTable; with firstRowIsHeader the first row names the columns.
+    /// </summary>
+    public static DataTable ToDataTable(string[,] array, bool firstRowIsHeader)
+    {
+      var dt = new DataTable();
+      int rows = array.GetLength(0), cols = array.GetLength(1);
+      for (int c = 0; c < cols; c++) dt.Columns.Add(firstRowIsHeader && rows > 0 ? array[0, c] : "Column" + (c + 1));
+      for (int r = firstRowIsHeader ? 1 : 0; r < rows; r++)
+      {
+        var row = dt.NewRow();
+        for (int c = 0; c < cols; c++) row[c] = array[r, c];
+        dt.Rows.Add(row);
+      }
+      return dt;
+    }
+
     /// <summary>
     /// Every way of picking one item from each list, in list order; the count is the product of
     /// the list sizes, and an empty list gives no combination.

@@ -49,7 +49,7 @@ Public Class FormSettings
             _guid = value
         End Set
     End Property
-    Public Property Key As String Implements ISerializable.Key
+    Public Property Key As String
         Get
             Return _Key.Value
         End Get

@@ -130,7 +130,7 @@ Partial Public Class pnlRTFEditor
 
 
     Private lChangeByCode As Boolean
-    Public Event GenericEvent(sender As Object, obj As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent(sender As Object, name As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
     Public Shadows Event TextChanged(sender As Object, args As EventArgs)
     Private Event UpdateVisualizedToolset(ToolSet As Object, lEnabledOnly As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
     Private Event GetRibbonTool(ToolKey As String, ByRef c As Tool) Implements IHasToolSet.GetTool
@@ -297,7 +297,7 @@ Partial Public Class pnlRTFEditor
 
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
 
         If lCtrl And KeyCode = Keys.B Then ToolSet.StateTool("Bold").Checked = Not ToolSet.StateTool("Bold").Checked
         If lCtrl And KeyCode = Keys.I Then ToolSet.StateTool("Italics").Checked = Not ToolSet.StateTool("Italics").Checked

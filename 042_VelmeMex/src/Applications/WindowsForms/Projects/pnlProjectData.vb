@@ -112,7 +112,7 @@ Public Class pnlProjectData
         End If
     End Sub
 
-    Public ReadOnly Property ResxFiles() As System.Collections.Generic.List(Of String)
+    Public ReadOnly Property ResxFiles() As System.Collections.Generic.List(Of String) Implements ILocalizable.ResxFiles
         Get
             Return VelmeMex.Localization.ResourceFiles.GetResxFiles(String.Format("Common\{0}", Name))
         End Get
