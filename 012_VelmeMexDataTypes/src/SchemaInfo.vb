@@ -30,6 +30,10 @@ Public Class SchemaInfo
         ''' A value the user sets up, edited as a number.
         ''' </summary>
         Setup = NumericUpDown
+        ''' <summary>
+        ''' No editor of its own, as Undefined.
+        ''' </summary>
+        None = Undefined
     End Enum
 
     Private Shared SchemaInfos As New List(Of SchemaInfo)

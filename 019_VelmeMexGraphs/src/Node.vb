@@ -68,6 +68,8 @@ Public Class Node
     Public Function GetAngle(other As Node) As Double
         Dim a = System.Math.Atan2(other.y - y, other.x - x)
         If a < 0 Then a += 2 * System.Math.PI
+        ' A direction a hair below the +X axis is the +X axis: it gives 0, not almost 2π.
+        If a > 2 * System.Math.PI - 0.000000001 Then a = 0
         Return a
     End Function
 

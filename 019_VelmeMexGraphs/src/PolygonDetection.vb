@@ -547,7 +547,7 @@ Namespace Tests
 
         <TestMethod()> Public Sub Case2()
             Dim pd As New PolygonDetector
-            Dim lines = (New Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
+            Dim lines = (New Geometry.Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
             Dim list = pd.Solve(lines, True)
 
             Assert.AreEqual(1, list.Count)
@@ -555,7 +555,7 @@ Namespace Tests
 
         <TestMethod()> Public Sub Case3()
             Dim pd As New PolygonDetector
-            Dim lines = (New Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
+            Dim lines = (New Geometry.Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
             lines.Add(Line.FromCenter(New Point(5, 5), 10, 0))
             Dim list = pd.Solve(lines)
 
@@ -564,7 +564,7 @@ Namespace Tests
 
         <TestMethod()> Public Sub Case4()
             Dim pd As New PolygonDetector
-            Dim lines = (New Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
+            Dim lines = (New Geometry.Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
             lines.Add(Line.FromCenter(New Point(5, 5), 10, 0))
             lines.Add(Line.FromCenter(New Point(5, 5), 10, Math.PI / 2))
             Dim list = pd.Solve(lines)
@@ -577,7 +577,7 @@ Namespace Tests
             ' The n segments through the centre at angles i·π/n point in n distinct directions,
             ' and the test expects 2n regions: 12 for n = 6.
             Dim n As Integer = 6
-            Dim lines = (New Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
+            Dim lines = (New Geometry.Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
 
             For i = 0 To n - 1
                 lines.Add(Line.FromCenter(New Point(5, 5), 15, i * Math.PI / n))
@@ -590,7 +590,7 @@ Namespace Tests
         <TestMethod()> Public Sub Case6()
             Dim pd As New PolygonDetector
             Dim n As Integer = 50
-            Dim lines = (New Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
+            Dim lines = (New Geometry.Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
 
             For i = 0 To n - 1
                 lines.Add(Line.FromCenter(New Point(5, 5), 15, i * Math.PI / n))

@@ -24,7 +24,7 @@ Public Class pnlDescriptions
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event GenericEvent(sender As Object, name As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
     Public Event DeleteRibbonGroupTools(key As String) Implements IHasToolSet.DeleteRibbonGroupTools
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
     End Sub
     Dim WithEvents _Controls As XControlList

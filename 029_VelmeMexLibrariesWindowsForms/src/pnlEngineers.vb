@@ -25,7 +25,7 @@ Public Class pnlEngineers
 	Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
 	Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
 	Private Event DeleteRibbonGroup As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
-	Public Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs)
+	Public Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
 		_Toolset.UpdateToolState(ToolKey, e)
 	End Sub
 

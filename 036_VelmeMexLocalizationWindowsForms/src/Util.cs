@@ -8,7 +8,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using VelmeMex.WindowsForms.Infragistics.Grids;
+using static VelmeMex.WindowsForms.Infragistics.Grids;
 
 namespace VelmeMex.Localization.WindowsForms
 {

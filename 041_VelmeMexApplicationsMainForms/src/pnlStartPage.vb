@@ -31,8 +31,8 @@ Public MustInherit Class pnlStartPage
 
     Public Event GenericEvent(sender As Object, cmd As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
     Private Event UpdateVisualizedToolset(sender As Object, reload As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
-    Public Event GetTool(cmd As String, ByRef t As Tool, ByRef found As Boolean) Implements IHasToolSet.GetTool
-    Public Event FocusRibbonTab(sender As Object, k As String) Implements IHasToolSet.FocusRibbonTab
+    Public Event GetTool(cmd As String, ByRef t As Tool) Implements IHasToolSet.GetTool
+    Public Event FocusRibbonTab(k As String) Implements IHasToolSet.FocusRibbonTab
     Public Event NewProject()
     Private Event DeleteRibbonGroup As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
@@ -788,7 +788,7 @@ Public MustInherit Class pnlStartPage
     ''' <param name="lShift"></param>
     ''' <param name="KeyCode"></param>
     ''' <remarks></remarks>
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements ILocalizable.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
         If lAlt AndAlso lCtrl AndAlso lShift AndAlso KeyCode = Keys.M Then
             Try
                 ResourceFiles.AllowEditOnCopy(True)
@@ -818,7 +818,7 @@ Public MustInherit Class pnlStartPage
         Next
 
         'Refresh license description (if it is not shown)
-        If License.Instance.Status = Licensing.Status.NoLicenseFound Then
+        If License.Instance.Status = Licensing.Status.NotFound Then
             TextLicense.Text = Me("LicenseNotFound")
         Else
             TextLicense.Text = $"{License.Instance.Description}{vbCrLf}{vbCrLf}{License.Instance.Restrictions.Description()}"

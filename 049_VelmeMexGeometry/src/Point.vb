@@ -1450,6 +1450,8 @@ Public Class Point
         X = 2
         CircleOutline = 3
         CircleFilled = 4
+        ''' <summary>An X drawn at the given size, for marks that must stand out.</summary>
+        bigX = 5
     End Enum
 
     Public Enum PointOrder

@@ -576,9 +576,9 @@ Partial Public Class Polyline
     End Sub
 
     Public Function DisplaceRight(length As Double) As Polyline
-        ' Adds length to Y only, mutating this instance.
+        ' Adds length to X only (towards the right), mutating this instance.
         Vertexes.ToList.ForEach(Sub(v)
-                                    v.Y += length
+                                    v.X += length
                                 End Sub)
         Return Me
     End Function

@@ -10,6 +10,7 @@ using Ude;
 
 namespace VelmeMex.SourceCode
 {
+    using FileSystem = VelmeMex.FileSystem.FileSystem;
     /// <summary>
     /// Identifies one source file by path. Lines, Bytes and the detected charset are read lazily
     /// and cached, so they go stale after any write until they are reset.

@@ -7,6 +7,7 @@ using VelmeMex.TSystem;
 
 namespace VelmeMex.SourceCode
 {
+    using FileSystem = VelmeMex.FileSystem.FileSystem;
     public class GitRepository
     {
         public readonly string RootFolder;
@@ -137,8 +138,8 @@ namespace VelmeMex.SourceCode
         {
             List<string> output = new List<string>();
 
-            ShellExecuteResult r = ShellExecutor.Shell("git", "status", string.Empty, captureConsoleOutput: true, 
-                consoleOutputAction: a => output.Add(a));
+            ShellExecuteResult r = ShellExecutor.Shell("git", "status", string.Empty,
+                logger: a => output.Add(a));
 
             string branchLine = output.First(l => l.Contains("On branch "));
             string branchName = branchLine.Replace("On branch ", string.Empty);

@@ -7,6 +7,7 @@ using VelmeMex.TSystem;
 
 namespace VelmeMex.SourceCode
 {
+    using FileSystem = VelmeMex.FileSystem.FileSystem;
     /// <summary>
     /// Wraps a resource file; its type comes from the extension and its GUIDs are read lazily on
     /// first access.

@@ -6,6 +6,7 @@ using VelmeMex.FileSystem;
 
 namespace VelmeMex.SourceCode
 {
+    using FileSystem = VelmeMex.FileSystem.FileSystem;
     /// <summary>
     /// Each instance is built from one solution file read in the constructor; later changes to that
     /// file are not picked up.
@@ -114,7 +115,7 @@ namespace VelmeMex.SourceCode
         {
             List<FileInfo> allFiles = new List<FileInfo>();
             List<DirectoryInfo> allDirs = new List<DirectoryInfo>();
-            IO.GetFilesAndDirsRecursively(rootFolder, out allFiles, out allDirs);
+            FileSystem.GetFilesAndDirsRecursively(rootFolder, ref allFiles, ref allDirs);
 
             return
                 allFiles.Where(f => f.Name.ToLowerInvariant().EndsWith(".sln"))

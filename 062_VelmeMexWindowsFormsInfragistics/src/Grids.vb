@@ -24,6 +24,44 @@ Public Class Grids
     EditAndAddRows
     RemoveRowsOnly
     EditAndRemoveRows
+    ' The modes the callers name besides; InitiateDisplayLayout sets each up like the mode it is grouped with there.
+    [ReadOnly]
+    View
+    NoEdit
+    ListOnly
+    Selecter
+    Cards
+    Dialog
+    MultiRowDetail
+    Slave
+    WithSortandFilter
+    ActiveRow
+    Big
+    Grouped
+    Layout
+    Medium
+    SingleChildren
+    none
+    DropDown
+    Editor
+    ColumnConfigurator
+    [Edit]
+    Editable
+    EditMode
+    CheckboxSelection
+    ReadOnlyEditable
+    SingleRowInForm
+    Options
+    AddRemoveOnly
+    ReadWrite
+    DataManipulator
+    EditWithInsertAndDelete
+    Allfunctions
+    [Default]
+    Extended
+    SingleBand
+    Advanced
+    Normal
   End Enum
 
   Public Shared Sub InitiateDisplayedColumns(Layout As UltraGridLayout,
@@ -131,7 +169,7 @@ Public Class Grids
     Select Case GridMode
       ' View and remove-only modes use RowSelect, so a click selects the row instead of opening a
       ' cell editor. The edit modes mark the active cell with a bold font and a black border.
-      Case Grids.GridMode.ViewOnly
+      Case Grids.GridMode.ViewOnly, Grids.GridMode.[ReadOnly], Grids.GridMode.View, Grids.GridMode.NoEdit, Grids.GridMode.ListOnly, Grids.GridMode.Selecter, Grids.GridMode.Cards, Grids.GridMode.Dialog, Grids.GridMode.MultiRowDetail, Grids.GridMode.Slave, Grids.GridMode.WithSortandFilter, Grids.GridMode.ActiveRow, Grids.GridMode.Big, Grids.GridMode.Grouped, Grids.GridMode.Layout, Grids.GridMode.Medium, Grids.GridMode.SingleChildren, Grids.GridMode.none, Grids.GridMode.DropDown
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
@@ -141,13 +179,13 @@ Public Class Grids
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
         Layout.Override.CellClickAction = Global.Infragistics.Win.UltraWinGrid.CellClickAction.RowSelect
-      Case Grids.GridMode.EditOnly
+      Case Grids.GridMode.EditOnly, Grids.GridMode.Editor, Grids.GridMode.ColumnConfigurator, Grids.GridMode.[Edit], Grids.GridMode.Editable, Grids.GridMode.EditMode, Grids.GridMode.CheckboxSelection, Grids.GridMode.ReadOnlyEditable, Grids.GridMode.SingleRowInForm, Grids.GridMode.Options
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
         Layout.Override.ActiveCellAppearance.BorderColor = System.Drawing.Color.Black
         Layout.Override.ActiveCellAppearance.FontData.Bold = DefaultableBoolean.True
-      Case Grids.GridMode.EditAndAddRows
+      Case Grids.GridMode.EditAndAddRows, Grids.GridMode.AddRemoveOnly
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.FixedAddRowOnTop
@@ -159,7 +197,7 @@ Public Class Grids
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
         Layout.Override.ActiveCellAppearance.BorderColor = System.Drawing.Color.Black
         Layout.Override.ActiveCellAppearance.FontData.Bold = DefaultableBoolean.True
-      Case Grids.GridMode.FullControl
+      Case Grids.GridMode.FullControl, Grids.GridMode.ReadWrite, Grids.GridMode.DataManipulator, Grids.GridMode.EditWithInsertAndDelete, Grids.GridMode.Allfunctions, Grids.GridMode.[Default], Grids.GridMode.Extended, Grids.GridMode.SingleBand, Grids.GridMode.Advanced, Grids.GridMode.Normal
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.FixedAddRowOnTop

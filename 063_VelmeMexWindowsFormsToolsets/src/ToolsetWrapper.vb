@@ -329,8 +329,8 @@ Public Class ToolsetWrapper
     Private ReadOnly Property VisibleTabs As List(Of RibbonTab)
         Get
             Dim ret As List(Of RibbonTab) = New List(Of RibbonTab)
-            For Each t As RibbonTab In _ToolbarsManager.Ribbon.Tabs
-                If t.Visible Then ret.Add(t)
+            For Each t As Infragistics.Win.UltraWinToolbars.RibbonTab In _ToolbarsManager.Ribbon.Tabs
+                If t.Visible Then ret.Add(New RibbonTab(t.Key, t.Caption, t.Tag?.ToString))
             Next
             Return ret
         End Get
@@ -657,10 +657,10 @@ Public Class ToolsetWrapper
         _ChangeByCode = False
     End Sub
 
-    Private Sub UpdateComboTool(ByVal infraCombo As ComboBoxTool, ByVal items As IEnumerable(Of Tuple(Of String, Object)), ByVal selecteditem As Object)
+    Private Sub UpdateComboTool(ByVal infraCombo As ComboBoxTool, ByVal items As IEnumerable(Of System.Tuple(Of String, Object)), ByVal selecteditem As Object)
         infraCombo.ValueList.ValueListItems.Clear()
         With infraCombo.ValueList.ValueListItems
-            For Each item As Tuple(Of String, Object) In items
+            For Each item As System.Tuple(Of String, Object) In items
                 Dim vi As New Infragistics.Win.ValueListItem(item.Item2, item.Item1)
                 .Add(vi)
             Next

@@ -155,7 +155,7 @@ Public Class XCheckBox
 
 
 #Region "IEdits"
-    Public Event ChangedData As XControls.IEdits.ChangedDataEventHandler
+    Public Event ChangedData As XControls.IEdits.ChangedDataEventHandler Implements XControls.IEdits.ChangedData
     Public ReadOnly Property ObjectName As String
         Get
             Return _ObjectName

@@ -337,7 +337,7 @@ Public Class XComboBox
     End Property
 
 
-    Public Event ChangedData As IEdits.ChangedDataEventHandler
+    Public Event ChangedData As IEdits.ChangedDataEventHandler Implements IEdits.ChangedData
 
 
     Private Sub ShowToolTipAfterUpdate(ByVal act As Undo.Command,

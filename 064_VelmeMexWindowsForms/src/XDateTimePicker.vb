@@ -17,7 +17,7 @@ Public Class XDateTimePicker
   Private _ObjectName As String
   Private _PropertyName As String
 
-  Event ChangedData As XControls.IEdits.ChangedDataEventHandler
+  Event ChangedData As XControls.IEdits.ChangedDataEventHandler Implements XControls.IEdits.ChangedData
 
   Public Sub New(datePick As DateTimePicker)
     _DatePick = datePick

@@ -16,7 +16,7 @@ Partial Public Class XGrid
     Implements IEdits
     Implements IUIElementDrawFilter
 
-    Public Event ChangedData As IEdits.ChangedDataEventHandler
+    Public Event ChangedData As IEdits.ChangedDataEventHandler Implements IEdits.ChangedData
     Public Event RightClick As XControls.ILocalizable.RightClickEventHandler
 
     Public Delegate Sub GridDragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs)

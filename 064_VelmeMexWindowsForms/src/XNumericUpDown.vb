@@ -35,7 +35,7 @@ Public Class XNumericUpDown
     Private _MaximumValue As Decimal
     Private _Increment As Decimal
 
-    Public Event ChangedData As IEdits.ChangedDataEventHandler
+    Public Event ChangedData As IEdits.ChangedDataEventHandler Implements IEdits.ChangedData
 
     Sub New(t As NumericUpDown)
         MyBase.New()

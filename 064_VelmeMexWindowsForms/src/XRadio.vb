@@ -243,7 +243,7 @@ Public Class XRadio
         Update()
     End Sub
 
-    Public Event ChangedData As IEdits.ChangedDataEventHandler
+    Public Event ChangedData As IEdits.ChangedDataEventHandler Implements IEdits.ChangedData
 
     Public Event RightClick As XControls.ILocalizable.RightClickEventHandler Implements XControls.ILocalizable.RightClick
 

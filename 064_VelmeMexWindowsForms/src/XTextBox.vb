@@ -16,7 +16,7 @@ Public Class XTextBox
     Private _TextBox As TextBox
     Private _DataObjects As List(Of Object)
 
-    Public Event ChangedData As IEdits.ChangedDataEventHandler
+    Public Event ChangedData As IEdits.ChangedDataEventHandler Implements IEdits.ChangedData
 
     Public Sub New(t As TextBox)
         _TextBox = t

@@ -35,7 +35,7 @@ Public Class XTrackBar
     ''' <summary>
     ''' Event caused when (one of) the objects has been updated through the control.
     ''' </summary>
-    Public Event ChangedData As XControls.IEdits.ChangedDataEventHandler
+    Public Event ChangedData As XControls.IEdits.ChangedDataEventHandler Implements XControls.IEdits.ChangedData
 
     Public Event InitializingAppearance(sender As XControl)
 

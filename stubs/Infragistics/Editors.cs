@@ -17,10 +17,15 @@ namespace Infragistics.Win
     public enum ToolTipImage { Default, None, Error, Info, Warning, Custom }
 
     /// <summary>An editor with buttons on its left and right.</summary>
-    public class EmbeddableEditorButtonBase : EditorWithText
+    public class EmbeddableEditorButtonBase : EmbeddableEditorBase
     {
         public EditorButtonsCollection ButtonsRight { get; } = new EditorButtonsCollection();
         public EditorButtonsCollection ButtonsLeft { get; } = new EditorButtonsCollection();
+        public ButtonDisplayStyle ButtonDisplayStyle { get; set; }
+        public event BeforeEditorButtonDropDownEventHandler BeforeEditorButtonDropDown;
+        public event EditorButtonEventHandler EditorButtonClick;
+        public void PerformEditorButtonClick(EditorButtonBase b) { EditorButtonClick?.Invoke(this, new EditorButtonEventArgs(b, null)); }
+        public bool PerformDropDown(EditorButtonBase b) { var e = new BeforeEditorButtonDropDownEventArgs(b, null); BeforeEditorButtonDropDown?.Invoke(this, e); return !e.Cancel; }
     }
 }
 
@@ -156,9 +161,9 @@ namespace Infragistics.Win.UltraWinEditors
     /// <summary>A text box with a value, buttons and an embeddable editor.</summary>
     public class UltraTextEditor : TextBox
     {
-        readonly EmbeddableEditorButtonBase _editor = new EmbeddableEditorButtonBase();
+        readonly EditorWithText _editor = new EditorWithText();
         public UltraTextEditor() { _editor.ButtonsRight.Owner = this; _editor.ButtonsLeft.Owner = this; _editor.ExternalControl = this; }
-        public EmbeddableEditorButtonBase Editor { get { return _editor; } }
+        public EditorWithText Editor { get { return _editor; } }
         public EditorButtonsCollection ButtonsRight { get { return _editor.ButtonsRight; } }
         public EditorButtonsCollection ButtonsLeft { get { return _editor.ButtonsLeft; } }
         public bool Nullable { get; set; }
@@ -206,14 +211,20 @@ namespace Infragistics.Win.UltraWinEditors
     /// <summary>A combo box holding a value list.</summary>
     public class UltraComboEditor : ComboBox
     {
-        public UltraComboEditor() { DropDownStyle = ComboBoxStyle.DropDownList; }
+        public UltraComboEditor() { base.DropDownStyle = ComboBoxStyle.DropDownList; }
         readonly ValueList _list = new ValueList();
         public ValueListItemsCollection Items2 { get { return _list.ValueListItems; } }
         public new ValueListItemsCollection Items { get { return _list.ValueListItems; } }
         public ValueList ValueList { get { return _list; } }
         public new object SelectedItem { get { var i = SelectedIndex; return i >= 0 && i < _list.ValueListItems.Count ? _list.ValueListItems[i] : null; } set { SelectedIndex = value == null ? -1 : _list.ValueListItems.IndexOf(value as ValueListItem); } }
         public object Value { get { return (SelectedItem as ValueListItem)?.DataValue; } set { var i = _list.FindByDataValue(value); SelectedIndex = i == null ? -1 : _list.ValueListItems.IndexOf(i); } }
-        public new Infragistics.Win.DropDownStyle DropDownStyle2 { get; set; }
+        /// <summary>DropDownList (1) lets only the list's items be chosen; DropDown (0) also takes typed text.</summary>
+        public new Infragistics.Win.DropDownStyle DropDownStyle
+        {
+            get { return base.DropDownStyle == ComboBoxStyle.DropDownList ? Infragistics.Win.DropDownStyle.DropDownList : Infragistics.Win.DropDownStyle.DropDown; }
+            set { base.DropDownStyle = value == Infragistics.Win.DropDownStyle.DropDown ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList; }
+        }
+        public new Infragistics.Win.AutoCompleteMode AutoCompleteMode { get; set; }
         public bool Nullable { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
         public bool UseAppStyling { get; set; } = true;
@@ -247,6 +258,9 @@ namespace Infragistics.Win.UltraWinEditors
         public string FormatString { get; set; }
         public bool Nullable { get; set; }
         public Appearance Appearance { get; set; } = new Appearance();
+        public Appearance DropDownAppearance { get; set; } = new Appearance();
+        public UIElementBorderStyle BorderStyle { get; set; }
+        public bool AlwaysInEditMode { get; set; }
         public bool UseAppStyling { get; set; } = true;
     }
 
@@ -280,6 +294,10 @@ namespace Infragistics.Win.UltraWinEditors
         public TrackBarTickmarkSettings MinorTickMarks { get; } = new TrackBarTickmarkSettings();
         public TrackBarThumbSettings ThumbSettings { get; } = new TrackBarThumbSettings();
         public TrackBarButtonSettings ButtonSettings { get; } = new TrackBarButtonSettings();
+        public Appearance ThumbAppearance { get; set; } = new Appearance();
+        public int TrackThickness { get; set; }
+        public TrackBarTickmarkSettings TickmarkSettingsMinor { get { return MinorTickMarks; } }
+        public TrackBarTickmarkSettings TickmarkSettingsMajor { get { return MajorTickMarks; } }
         public IUIElementDrawFilter DrawFilter { get; set; }
         public event TrackBarValueChangingEventHandler ValueObjectChanging;
         public event EventHandler ValueObjectChanged;
@@ -287,9 +305,11 @@ namespace Infragistics.Win.UltraWinEditors
         protected override void OnScroll(EventArgs e)
         {
             var src = Value > _last ? TrackBarActionSource.ScrollActionSmallIncrement : TrackBarActionSource.ScrollActionSmallDecrement;
-            var a = new TrackBarValueChangingEventArgs(Value, src);
+            var a = new TrackBarValueChangingEventArgs(_last, Value, src);
             ValueObjectChanging?.Invoke(this, a);
             if (a.Cancel) { Value = _last; return; }
+            var v = Convert.ToInt32(a.NewValue);
+            if (v != Value) Value = Math.Max(Minimum, Math.Min(Maximum, v));
             base.OnScroll(e);
         }
         protected override void OnValueChanged(EventArgs e) { _last = Value; base.OnValueChanged(e); ValueObjectChanged?.Invoke(this, e); }
@@ -299,15 +319,19 @@ namespace Infragistics.Win.UltraWinEditors
     public class TrackBarButtonSettings { public bool ShowMinMaxButtons { get; set; } public bool ShowIncrementButtons { get; set; } }
     public class TrackBarValueChangingEventArgs : CancelEventArgs
     {
-        public TrackBarValueChangingEventArgs(object newValue, TrackBarActionSource source) { NewValue = newValue; ActionSource = source; }
-        public object NewValue { get; }
-        public TrackBarActionSource ActionSource { get; }
+        public TrackBarValueChangingEventArgs(object oldValue, object newValue, TrackBarActionSource source) { OldValue = oldValue; NewValue = newValue; Source = source; }
+        public object OldValue { get; }
+        public object NewValue { get; set; }
+        public TrackBarActionSource Source { get; }
+        public TrackBarActionSource ActionSource { get { return Source; } }
     }
     public delegate void TrackBarValueChangingEventHandler(object sender, TrackBarValueChangingEventArgs e);
 
     /// <summary>A colour choice: shows the colour, opens the colour dialog on click.</summary>
-    public class UltraColorPicker : Button
+    public class UltraColorPicker : Button, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         Color _color = Color.Empty;
         public UltraColorPicker() { UpdateLook(); }
         public Color Color { get { return _color; } set { if (_color == value) return; _color = value; UpdateLook(); ColorChanged?.Invoke(this, EventArgs.Empty); ValueChanged?.Invoke(this, EventArgs.Empty); } }

@@ -9,13 +9,21 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using Infragistics.Win.UltraWinTabs;
+
+namespace Infragistics.Win.UltraWinTabs
+{
+    public enum TabOrientation { Default, TopLeft, TopRight, BottomLeft, BottomRight, LeftTop, LeftBottom, RightTop, RightBottom }
+    public enum TabLayoutStyle { Default, SingleRowAutoSize, SingleRowFixed, SingleRowSizeToFit, SingleRowCompressed, SingleRowTabsPerRow, MultiRowAutoSize, MultiRowFixed, MultiRowSizeToFit, MultiRowTabsPerRow, MultiRowBalanced, WrapColumns }
+    public enum MultiRowSelectionStyle { Default, MoveSelectedRowToBottom, HighlightTab, HighlightRow, MoveSelectedRowToTop }
+    /// <summary>The element of one tab's header; TabItem is the tab.</summary>
+    public class TabItemUIElement : UIElement { public object TabItem { get; set; } }
+}
 
 namespace Infragistics.Win.UltraWinTabControl
 {
     public enum UltraTabControlStyle { Default, Flat, PropertyPage, PropertyPageFlat, Wizard, Excel, Office2003, VisualStudio2005, Office2007Ribbon, Office2010, Office2010Ribbon, PropertyPages2003, Excel2007Alternate, WindowsVistaExplorer, StateButtons, NotePage, NotePageFlat }
     public enum ViewStyle { Default, Standard, Office2003, Office2007, Office2010, Office2013, VisualStudio2005, VisualStudio2008 }
-    public enum TabOrientation { Default, TopLeft, TopRight, BottomLeft, BottomRight, LeftTop, LeftBottom, RightTop, RightBottom }
-    public enum TabLayoutStyle { Default, SingleRowAutoSize, SingleRowFixed, SingleRowSizeToFit, SingleRowCompressed, SingleRowTabsPerRow, MultiRowAutoSize, MultiRowFixed, MultiRowSizeToFit, MultiRowTabsPerRow, MultiRowBalanced, WrapColumns }
     public enum TabCloseButtonVisibility { Default, Always, Never, WhenSelected, WhenSelectedOrHotTracked }
     public enum TabCloseButtonLocation { Default, None, Tab, HeaderArea }
     public enum TabButtonStyle { Default }
@@ -136,8 +144,20 @@ namespace Infragistics.Win.UltraWinTabControl
         public Control.ControlCollection SharedControls { get { return (_shared ?? (_shared = new UltraTabSharedControlsPage())).Controls; } }
         public UltraTabControlStyle Style { get; set; }
         public ViewStyle ViewStyle { get; set; }
-        public TabOrientation TabOrientation { get; set; }
+        TabOrientation _orientation;
+        public TabOrientation TabOrientation
+        {
+            get { return _orientation; }
+            set
+            {
+                _orientation = value;
+                var s = value.ToString();
+                Alignment = s.StartsWith("Bottom") ? TabAlignment.Bottom : s.StartsWith("Left") ? TabAlignment.Left : s.StartsWith("Right") ? TabAlignment.Right : TabAlignment.Top;
+            }
+        }
         public TabLayoutStyle TabLayoutStyle { get; set; }
+        public MultiRowSelectionStyle MultiRowSelectionStyle { get; set; }
+        public Size TabSize { get; set; }
         public TabCloseButtonVisibility CloseButtonVisibility { get; set; }
         public TabCloseButtonLocation CloseButtonLocation { get; set; }
         public ScrollButtons ScrollButtons { get; set; }

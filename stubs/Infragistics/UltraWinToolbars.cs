@@ -922,11 +922,14 @@ namespace Infragistics.Win.UltraWinToolbars
         public bool ShowShortcutsInToolTips { get; set; }
         public bool LockToolbars { get; set; }
         public bool UseAppStyling { get; set; } = true;
+        public int DesignerFlags { get; set; }
+        public DefaultableBoolean AutoGenerateKeyTips { get; set; }
+        public Appearance Appearance { get; set; } = new Appearance();
         public bool UseLargeImagesOnMenu { get; set; }
         public bool UseLargeImagesOnToolbar { get; set; }
         public bool AlwaysShowMenusExpanded { get; set; }
         public bool RuntimeCustomizationOptions2 { get; set; }
-        public bool IsGlassSupported { get { return false; } }
+        public bool IsGlassSupported { get; set; }
         public FormDisplayStyle FormDisplayStyle { get; set; }
         public MdiMergeable MdiMergeable2 { get; set; }
         public bool MdiMergeable { get; set; }
@@ -964,6 +967,10 @@ namespace Infragistics.Win.UltraWinToolbars
         public event ToolKeyEventHandler ToolKeyDown;
         public event ToolKeyEventHandler ToolKeyPress;
         public event EventHandler BeforeApplicationMenuDropDown;
+        public event UIElementEventHandler MouseEnterElement;
+        public event UIElementEventHandler MouseLeaveElement;
+        internal void RaiseMouseEnter(Control c, ToolBase tool) { MouseEnterElement?.Invoke(this, new UIElementEventArgs(new ToolUIElement { Tool = tool, Control = c, Context = tool })); }
+        internal void RaiseMouseLeave(Control c, ToolBase tool) { MouseLeaveElement?.Invoke(this, new UIElementEventArgs(new ToolUIElement { Tool = tool, Control = c, Context = tool })); }
         public event EventHandler AfterApplicationMenuCloseup;
 
         /// <summary>Clicks a tool: state buttons flip (keeping their option set), then ToolClick.</summary>
@@ -1067,6 +1074,7 @@ namespace Infragistics.Win.UltraWinToolbars
             }
         }
         public bool UseAppStyling { get; set; } = true;
+        public int InitialResizeAreaExtent { get; set; }
 
         internal void Rebuild()
         {
@@ -1091,6 +1099,8 @@ namespace Infragistics.Win.UltraWinToolbars
                     var ts = new ToolStrip { Dock = _position == DockedPosition.Left || _position == DockedPosition.Right ? DockStyle.Left : DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden, Name = bar.Key, Text = bar.Text };
                     if (ts.Dock == DockStyle.Left) ts.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow;
                     FillStrip(m, ts.Items, bar.Tools);
+                    ts.MouseEnter += (s, e) => m.RaiseMouseEnter(ts, null);
+                    ts.MouseLeave += (s, e) => m.RaiseMouseLeave(ts, null);
                     Controls.Add(ts);
                     size += ts.Dock == DockStyle.Left ? ts.PreferredSize.Width : ts.PreferredSize.Height;
                 }
@@ -1111,6 +1121,8 @@ namespace Infragistics.Win.UltraWinToolbars
                         if (tab == m.Ribbon.SelectedTab) tc.SelectedTab = page;
                     }
                     tc.SelectedIndexChanged += (s, e) => { if (tc.SelectedTab?.Tag is RibbonTab rt) m.Ribbon.SelectedTab = rt; };
+                    tc.MouseEnter += (s, e) => m.RaiseMouseEnter(tc, null);
+                    tc.MouseLeave += (s, e) => m.RaiseMouseLeave(tc, null);
                     Controls.Add(tc);
                     size += tc.Height;
                 }

@@ -86,9 +86,9 @@ namespace Infragistics.Win.UltraWinTree
         public int Width { get; set; } = 100;
         public int MinWidth { get; set; }
         public int MaxWidth { get; set; }
-        public bool AllowCellEdit { get { return AllowCellEditResolved != UltraWinTree.AllowCellEdit.Disabled && AllowCellEditResolved != UltraWinTree.AllowCellEdit.ReadOnly; } }
-        public AllowCellEdit AllowCellEditResolved { get; set; }
-        public AllowCellEdit AllowCellEditMode { get { return AllowCellEditResolved; } set { AllowCellEditResolved = value; } }
+        public AllowCellEdit AllowCellEdit { get; set; }
+        public AllowCellEdit AllowCellEditResolved { get { return AllowCellEdit; } }
+        public void ResetAllowCellEdit() { AllowCellEdit = UltraWinTree.AllowCellEdit.Default; }
         public Appearance CellAppearance { get; set; } = new Appearance();
         public Appearance ActiveCellAppearance { get; set; } = new Appearance();
         public Appearance HeaderAppearance { get; set; } = new Appearance();
@@ -110,7 +110,7 @@ namespace Infragistics.Win.UltraWinTree
         public void PerformAutoResize(ColumnAutoSizeMode mode) { }
         public object Tag { get; set; }
     }
-    public enum AllowCellEdit { Default, Disabled, ReadOnly, Full, AllowEditIfItemEditorExists }
+    public enum AllowCellEdit { Default, Disabled, ReadOnly, Full, AllowEditIfItemEditorExists, ActivateOnly }
     public class UltraTreeNodeColumnHeader { public string Caption { get; set; } public Appearance Appearance { get; set; } = new Appearance(); }
     public class UltraTreeColumnLayoutInfo
     {
@@ -189,6 +189,7 @@ namespace Infragistics.Win.UltraWinTree
         internal UltraTreeNodeCell(UltraTreeNode node, UltraTreeNodeColumn column) { Node = node; Column = column; }
         public UltraTreeNode Node { get; }
         public UltraTreeNodeColumn Column { get; }
+        public string Key { get { return Column?.Key; } }
         object _value;
         public object Value { get { return _value; } set { var old = _value; _value = value; Node.Control?.CellValueSet(this, old); } }
         public string Text { get { var v = _value; if (v == null) return ""; int i = -1; var vl = ValueList ?? Column.ValueList; if (vl != null) return vl.GetText(v, ref i); if (v is IFormattable f && !string.IsNullOrEmpty(Column.Format)) return f.ToString(Column.Format, Column.FormatProvider); return v.ToString(); } }
@@ -218,6 +219,7 @@ namespace Infragistics.Win.UltraWinTree
         public UltraTreeNode Node { get { return Cell?.Node; } }
         public UltraTreeNodeColumn Column { get { return Cell?.Column; } }
     }
+    public class UltraTreeUIElement : UIElement { }
     public class TreeNodeUIElement : UIElement { public UltraTreeNode Node { get; set; } }
     public class NodeTextUIElement : UIElement { public UltraTreeNode Node { get; set; } }
 
@@ -309,6 +311,12 @@ namespace Infragistics.Win.UltraWinTree
                 default: return i > 0 ? coll[i - 1] : null;
             }
         }
+        public UltraTreeNodeColumnSet DataColumnSetResolved { get { return ColumnSetResolved; } }
+        EmbeddableEditorBase _editor;
+        /// <summary>The editor of the node's text.</summary>
+        public EmbeddableEditorBase EditorResolved { get { return _editor ?? (_editor = new EditorWithText()); } }
+        /// <summary>Ends editing of whichever of the node's cells is being edited.</summary>
+        public void EndCellEdit(bool cancel) { foreach (var c in Cells) if (c.IsInEditMode) { if (Control != null) Control.ExitCellEdit(c, cancel); else c.IsInEditMode = false; } }
         public void BringIntoView() { Control?.EnsureVisible(this); }
         public void BringIntoView(bool includeChildren) { BringIntoView(); }
         public void ExpandAll() { Expanded = true; foreach (var n in Nodes) n.ExpandAll(); }
@@ -429,17 +437,40 @@ namespace Infragistics.Win.UltraWinTree
     public class CancelableNodeEventArgs : CancelEventArgs { public CancelableNodeEventArgs(UltraTreeNode node) { TreeNode = node; } public UltraTreeNode TreeNode { get; } }
     public class SelectEventArgs : EventArgs { public SelectEventArgs(SelectedNodesCollection newSelections) { NewSelections = newSelections; } public SelectedNodesCollection NewSelections { get; } }
     public class BeforeSelectEventArgs : CancelEventArgs { public BeforeSelectEventArgs(SelectedNodesCollection newSelections) { NewSelections = newSelections; } public SelectedNodesCollection NewSelections { get; } }
-    public class CellEventArgs : EventArgs { public CellEventArgs(UltraTreeNodeCell cell) { Cell = cell; } public UltraTreeNodeCell Cell { get; } }
-    public class CancelableCellEventArgs : CancelEventArgs { public CancelableCellEventArgs(UltraTreeNodeCell cell) { Cell = cell; } public UltraTreeNodeCell Cell { get; } }
-    public class BeforeCellEnterEditModeEventArgs : CancelableCellEventArgs { public BeforeCellEnterEditModeEventArgs(UltraTreeNodeCell cell) : base(cell) { } }
+    public class CellEventArgs : EventArgs
+    {
+        public CellEventArgs(UltraTreeNodeCell cell) { Cell = cell; }
+        public CellEventArgs(UltraTreeNode node, UltraTreeNodeColumn column) { Cell = node.Cells[column]; }
+        public UltraTreeNodeCell Cell { get; }
+        public UltraTreeNode Node { get { return Cell.Node; } }
+        public UltraTreeNodeColumn Column { get { return Cell.Column; } }
+    }
+    public class CancelableCellEventArgs : CancelEventArgs
+    {
+        public CancelableCellEventArgs(UltraTreeNodeCell cell) { Cell = cell; }
+        public CancelableCellEventArgs(UltraTreeNode node, UltraTreeNodeColumn column) { Cell = node.Cells[column]; }
+        public UltraTreeNodeCell Cell { get; }
+        public UltraTreeNode Node { get { return Cell.Node; } }
+        public UltraTreeNodeColumn Column { get { return Cell.Column; } }
+    }
+    public class BeforeCellEnterEditModeEventArgs : CancelableCellEventArgs
+    {
+        public BeforeCellEnterEditModeEventArgs(UltraTreeNodeCell cell) : base(cell) { }
+        public BeforeCellEnterEditModeEventArgs(UltraTreeNode node, UltraTreeNodeColumn column) : base(node, column) { }
+    }
     public class BeforeCellExitEditModeEventArgs : CancelableCellEventArgs
     {
         public BeforeCellExitEditModeEventArgs(UltraTreeNodeCell cell, bool cancelingEditOperation, bool forceExit) : base(cell) { CancelingEditOperation = cancelingEditOperation; ForceExit = forceExit; }
+        public BeforeCellExitEditModeEventArgs(UltraTreeNode node, UltraTreeNodeColumn column, bool cancelingEditOperation) : base(node, column) { CancelingEditOperation = cancelingEditOperation; }
         public bool CancelingEditOperation { get; }
         public bool ForceExit { get; }
         public bool ApplyChanges { get; set; } = true;
     }
-    public class AfterCellExitEditModeEventArgs : CellEventArgs { public AfterCellExitEditModeEventArgs(UltraTreeNodeCell cell) : base(cell) { } }
+    public class AfterCellExitEditModeEventArgs : CellEventArgs
+    {
+        public AfterCellExitEditModeEventArgs(UltraTreeNodeCell cell) : base(cell) { }
+        public AfterCellExitEditModeEventArgs(UltraTreeNode node, UltraTreeNodeColumn column) : base(node, column) { }
+    }
     public class CellValueChangedEventArgs : CellEventArgs
     {
         public CellValueChangedEventArgs(UltraTreeNodeCell cell, object currentValue) : base(cell) { CurrentValue = currentValue; }
@@ -479,7 +510,7 @@ namespace Infragistics.Win.UltraWinTree
         }
 
         public new TreeNodesCollection Nodes { get; }
-        public Override Override { get; } = new Override();
+        public Override Override { get; set; } = new Override();
         public NodeLevelOverridesCollection NodeLevelOverrides { get; } = new NodeLevelOverridesCollection();
         public UltraTreeColumnSettings ColumnSettings { get; } = new UltraTreeColumnSettings();
         public SelectedNodesCollection SelectedNodes { get; } = new SelectedNodesCollection();

@@ -25,9 +25,11 @@ namespace Infragistics.Win
     public enum DrawPhase { None = 0, BeforeDrawElement = 1, AfterDrawElement = 2, BeforeDrawBackColor = 4, AfterDrawBackColor = 8, BeforeDrawImageBackground = 16, AfterDrawImageBackground = 32, BeforeDrawImage = 64, AfterDrawImage = 128, BeforeDrawBorders = 256, AfterDrawBorders = 512, BeforeDrawForeground = 1024, AfterDrawForeground = 2048, BeforeDrawChildElements = 4096, AfterDrawChildElements = 8192, BeforeDrawTheme = 16384, AfterDrawTheme = 32768, BeforeDrawFocus = 65536, AfterDrawFocus = 131072 }
     public enum ConversionDirection { EditorToOwner, OwnerToEditor, EditorToDisplay, DisplayToEditor }
     public enum ValueListDisplayStyle { Default, DisplayText, DataValue, DisplayTextAndPicture, Picture }
-    public enum DropDownStyle { Default, DropDown, DropDownList }
+    public enum DropDownStyle { DropDown = 0, DropDownList = 1, Default = 2 }
     public enum UIFlatMode { Default, True, False }
     public enum ScrollbarDisplayStyle { Default, Always, Never }
+    public enum AutoCompleteMode { Default, None, Append, Suggest, SuggestAppend }
+    public enum AlphaBlendMode { Disabled, Standard, Optimized }
 
     /// <summary>How an element looks: colours, image, alignment. Plain data.</summary>
     [Serializable]
@@ -105,6 +107,9 @@ namespace Infragistics.Win
         public DefaultableBoolean Italic { get; set; }
         public DefaultableBoolean Underline { get; set; }
         public DefaultableBoolean Strikeout { get; set; }
+        public string BoldAsString { get { return Bold.ToString(); } set { Bold = (DefaultableBoolean)Enum.Parse(typeof(DefaultableBoolean), value, true); } }
+        public string ItalicAsString { get { return Italic.ToString(); } set { Italic = (DefaultableBoolean)Enum.Parse(typeof(DefaultableBoolean), value, true); } }
+        public string UnderlineAsString { get { return Underline.ToString(); } set { Underline = (DefaultableBoolean)Enum.Parse(typeof(DefaultableBoolean), value, true); } }
         public string Name { get; set; }
         public float SizeInPoints { get; set; }
         public void Reset() { Bold = Italic = Underline = Strikeout = DefaultableBoolean.Default; Name = null; SizeInPoints = 0; }
@@ -269,6 +274,13 @@ namespace Infragistics.Win
             return Rect.Contains(point) ? this : null;
         }
         public virtual void DirtyChildElements() { }
+        /// <summary>Paints the element's appearance onto the graphics (plain: its back colour).</summary>
+        public void Draw(Graphics graphics, Rectangle invalidRect, bool doubleBuffer, AlphaBlendMode alphaBlendMode)
+        {
+            if (graphics == null) return;
+            var c = Control?.BackColor ?? SystemColors.Window;
+            using (var b = new SolidBrush(c)) graphics.FillRectangle(b, Rect);
+        }
         public void Invalidate() { if (Control != null) Control.Invalidate(); }
         public void VerifyChildElements() { }
     }
@@ -375,6 +387,8 @@ namespace Infragistics.Win
         public string CurrentEditText { get; set; }
         public Control ExternalControl { get; set; }
         public bool SupportsSelectableText { get { return this is EditorWithText; } }
+        /// <summary>True when the text being edited converts to the owner's data type.</summary>
+        public bool IsValid { get; set; } = true;
         public virtual int SelectionStart { get; set; }
         public virtual int SelectionLength { get; set; }
         public virtual string SelectedText { get; set; }
@@ -383,7 +397,7 @@ namespace Infragistics.Win
         public void OnValueChanged() { ValueChanged?.Invoke(this, EventArgs.Empty); }
         public object Tag { get; set; }
     }
-    public class EditorWithText : EmbeddableEditorBase
+    public class EditorWithText : EmbeddableEditorButtonBase
     {
         public EditorWithText() { }
         public EditorWithText(object owner) { }

@@ -19,13 +19,15 @@ namespace VectorDraw.Professional.vdObjects
     public class vdLayout : vdPrimary
     {
         public vdLayout() { }
-        public vdLayout(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; }
+        public vdLayout(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; ActiveAction = new VectorDraw.Professional.Actions.ActionManager(this); }
         public string Name { get; set; } = "Model";
         public vdEntities Entities { get; set; } = new vdEntities();
         public Box BoundingBox { get { return Entities.GetBoundingBox(); } }
         public Box GetExtents() { return Entities.GetBoundingBox(); }
         public gPoint ViewCenter { get; set; } = new gPoint();
         public Color BkColorEx { get; set; } = Color.White;
+        /// <summary>The running action; the idle ActionManager when no command runs.</summary>
+        public VectorDraw.Actions.BaseAction ActiveAction { get; set; }
         public double ViewSize { get; set; } = 10;
         public void ZoomExtents()
         {
@@ -78,6 +80,7 @@ namespace VectorDraw.Professional.vdObjects
         public vdLineTypes LineTypes { get; private set; }
         public vdImageDefs Images { get; private set; }
         public vdSelections Selections { get; private set; }
+        public vdArray<vdGroup> Groups { get; private set; } = new vdArray<vdGroup>();
         public Dictionary<string, object> TextStyles { get; } = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         public Dictionary<string, object> DimStyles { get; } = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         public List<Color> Palette { get; } = new List<Color> { Color.Black, Color.Red, Color.Yellow, Color.Green, Color.Cyan, Color.Blue, Color.Magenta, Color.White };
@@ -105,6 +108,7 @@ namespace VectorDraw.Professional.vdObjects
             LineTypes.Add("SOLID");
             Images = new vdImageDefs { Owner = this };
             Selections = new vdSelections();
+            Groups = new vdArray<vdGroup>();
             FileName = "";
             IsModified = false;
             AfterNewDocument?.Invoke(this, EventArgs.Empty);

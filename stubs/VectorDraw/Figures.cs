@@ -696,12 +696,20 @@ namespace VectorDraw.Professional.vdFigures
         }
     }
 
-    /// <summary>A figure grouping other figures.</summary>
+}
+
+namespace VectorDraw.Professional.vdPrimaries
+{
+    /// <summary>A named group of figures of a document (vdDocument.Groups).</summary>
     [Serializable]
     public class vdGroup : vdFigure
     {
         public vdGroup() { }
         public vdGroup(vdDocument doc) { SetUnRegisterDocument(doc); }
+        public vdGroup(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; }
+        public bool AddItem(vdFigure fig) { return Entities.AddItem(fig); }
+        public void Add(vdFigure fig) { Entities.AddItem(fig); }
+        public bool RemoveItem(vdFigure fig) { return Entities.RemoveItem(fig); }
         public string Name { get; set; } = "";
         public vdEntities Entities { get; } = new vdEntities();
         public override gPoints GetDefinitionPoints() { return new gPoints(Entities.Cast<vdFigure>().SelectMany(f => f.GetDefinitionPoints())); }

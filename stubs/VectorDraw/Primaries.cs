@@ -143,7 +143,8 @@ namespace VectorDraw.Professional.vdPrimaries
             return Internal.Intersections.Intersect(this, other, mode, points);
         }
 
-        public virtual void Draw(object render) { }
+        /// <summary>Draws the figure to the render (the stand-in's render just keeps it).</summary>
+        public virtual void Draw(VectorDraw.Render.vdRender render) { render?.Drawn.Add(this); }
     }
 
     /// <summary>A named line pattern.</summary>

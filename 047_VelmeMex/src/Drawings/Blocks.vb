@@ -1109,9 +1109,9 @@ Public Class Blocks
         If sCaption <> "" Then
             ' With a caption the grid starts one row lower. The caption band spans y = -nRowHeight
             ' to 0, and its text is centred at (width/2, -nRowHeight/2).
-            p0 = p0.Polar(-Math.PI / 2, nRowHeight) 'Go one extra row down for the caption
+            p0 = p0.Polar(-System.Math.PI / 2, nRowHeight) 'Go one extra row down for the caption
             Dim pCaption = p0.Polar(0, nTableWidth / 2) ' Caption is centred on the table
-            pCaption = pCaption.Polar(Math.PI / 2, nRowHeight / 2) ' Caption should be in the centre of the row
+            pCaption = pCaption.Polar(System.Math.PI / 2, nRowHeight / 2) ' Caption should be in the centre of the row
 
             AddTextToBlock(Doc, Block, sCaption, pCaption, nTextHeight, 0, PenColors.ByLayer, CType(6, VdConstHorJust), CType(100, VdConstVerJust), "")
 
@@ -1127,8 +1127,8 @@ Public Class Blocks
         Dim p1 As gPoint = p0.Polar(0, nTableWidth)
         ' The grid hangs downward from p0: p0 is top-left, p1 top-right, p2 bottom-right and p3
         ' bottom-left.
-        Dim p2 As gPoint = p1.Polar(-Math.PI / 2, nTableHeight)
-        Dim p3 As gPoint = p0.Polar(-Math.PI / 2, nTableHeight)
+        Dim p2 As gPoint = p1.Polar(-System.Math.PI / 2, nTableHeight)
+        Dim p3 As gPoint = p0.Polar(-System.Math.PI / 2, nTableHeight)
 
         '2a. Highlight cells
         If HighlightedCells IsNot Nothing Then
@@ -1159,15 +1159,15 @@ Public Class Blocks
         If lDrawHorLines = True Then
             ' Only the inner horizontal lines are drawn here, rows-1 of them, starting one row
             ' below the top. The top and bottom edges come from the border.
-            Dim p01 As gPoint = p0.Polar(-Math.PI / 2, nRowHeight)
-            Dim p11 As gPoint = p1.Polar(-Math.PI / 2, nRowHeight)
+            Dim p01 As gPoint = p0.Polar(-System.Math.PI / 2, nRowHeight)
+            Dim p11 As gPoint = p1.Polar(-System.Math.PI / 2, nRowHeight)
 
             For nrow = 0 To (UBound(GridArray, 2) - 1)
                 AddPlineToBlock(Doc, Block,
                                    PenColors.ByLayer, VdConstPlineFlag.PlFlagOPEN, 0.0,
                                    p01, p11)
-                p01 = p01.Polar(-Math.PI / 2, nRowHeight)
-                p11 = p11.Polar(-Math.PI / 2, nRowHeight)
+                p01 = p01.Polar(-System.Math.PI / 2, nRowHeight)
+                p11 = p11.Polar(-System.Math.PI / 2, nRowHeight)
             Next nrow
         End If
 
@@ -1206,7 +1206,7 @@ Public Class Blocks
                 nOffsetX = (nRowHeight - nTextHeight) / 2
                 ' nOffsetX is reused as the vertical offset, which puts the text (nRowHeight -
                 ' nTextHeight) / 2 above the cell bottom. Example: row 10 and text 5 give 2.5.
-                Dim pText = pCell.Polar(Math.PI / 2, nOffsetX)
+                Dim pText = pCell.Polar(System.Math.PI / 2, nOffsetX)
 
                 ' Draw the text...
                 Dim Text As vdFigures.vdText

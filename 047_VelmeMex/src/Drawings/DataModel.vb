@@ -370,9 +370,9 @@ Namespace Drawings
                 Get
                     ' An AbsolutePath form "D:\forms\A4.dwg" is shown as "A4.dwg (D:\forms)"; an
                     ' Embedded form is shown as "[A4.dwg]".
-                    Dim s As String = IO.Path.GetFileName(FilePath)
+                    Dim s As String = System.IO.Path.GetFileName(FilePath)
                     If Type = FormTypes.Embedded Then s = "[" & s & "]"
-                    If Type = FormTypes.AbsolutePath Then s = s & " (" & IO.Path.GetDirectoryName(FilePath) & ")"
+                    If Type = FormTypes.AbsolutePath Then s = s & " (" & System.IO.Path.GetDirectoryName(FilePath) & ")"
                     Return s
                 End Get
             End Property
@@ -425,7 +425,7 @@ Namespace Drawings
                     Dim sLogoBase64 As String = ""
                     If attributes.TryGetValue("FORMLOGO", sLogoBase64) = False Then Return Nothing
                     Dim bytes As Byte() = Convert.FromBase64String(sLogoBase64)
-                    Dim ms As New IO.MemoryStream(bytes)
+                    Dim ms As New System.IO.MemoryStream(bytes)
                     Dim logo As Drawing.Image = Drawing.Image.FromStream(ms)
                     ms.Close()
                     Return logo
@@ -512,7 +512,7 @@ Namespace Drawings
                 ' the box width.
                 If m90 Then
                     Dim m_rot As New VectorDraw.Geometry.Matrix()
-                    m_rot.RotateZMatrix((Math.PI / 2.0))
+                    m_rot.RotateZMatrix((System.Math.PI / 2.0))
                     nImage.Transformby(m_rot)
                     nImage.ImageScale = logoDocDimmensionsBox.Height
                     nImage.InsertionPoint = logoDocDimmensionsBox.BottomRight.TogPoint()

@@ -223,6 +223,14 @@ Public Class FiguresGroup
       Return GetFigures(Recursive)
     End Get
   End Property
+  ''' <summary>
+  ''' The figures of the group and of its subgroups.
+  ''' </summary>
+  Public ReadOnly Property FigureObjects As IList(Of vdFigure)
+    Get
+      Return GetFigures(True)
+    End Get
+  End Property
   Public ReadOnly Property GetFigures(Optional Recursive As Boolean = True) As IList(Of vdFigure)
     Get
       Dim ret As New List(Of vdFigure)

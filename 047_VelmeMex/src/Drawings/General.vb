@@ -167,7 +167,7 @@ Public Class General
     Public Shared Function Abs_X_Y(P1 As gPoint, nradius As Double, nphi_deg As Double) As gPoint
 
         Dim nphi_radians As Double = General.DToR(nphi_deg)
-        Dim rval As New gPoint(P1(0) + nradius * Math.Cos(nphi_radians), P1(1) + nradius * Math.Sin(nphi_radians))
+        Dim rval As New gPoint(P1(0) + nradius * System.Math.Cos(nphi_radians), P1(1) + nradius * System.Math.Sin(nphi_radians))
 
         Return rval
 
@@ -179,7 +179,7 @@ Public Class General
 
         Dim rval As Double
 
-        rval = nDegrees * Math.PI / 180
+        rval = nDegrees * System.Math.PI / 180
 
         Return rval
 
@@ -436,7 +436,7 @@ Public Class General
         txt.TextString = "(" & CStr(p.x) & ", " & CStr(p.y) & ")"
         txt.PenColor = New vdColor(Color.Red)
 
-        txt.InsertionPoint = p.Polar(3 * Math.PI / 2, 2) 'mark text 2 units below
+        txt.InsertionPoint = p.Polar(3 * System.Math.PI / 2, 2) 'mark text 2 units below
 
         Doc.ActiveLayOut.Entities.AddItem(txt)
 
@@ -513,7 +513,7 @@ Public Class General
 
         Dim eps As Double = 0.01
 
-        If Math.Abs(first - second) < eps Then
+        If System.Math.Abs(first - second) < eps Then
 
             Return True
 
@@ -668,14 +668,14 @@ Public Class General
         a2 = p1.GetAngle(p2)
         a3 = (a2 + a1) / 2
         da = a3 - a2
-        d2 = Math.Sin(da)
+        d2 = System.Math.Sin(da)
 
         ' When both arms have the same direction the distance would divide by zero, so the caller
         ' gets Nothing.
         If d2 = 0 Then Return Nothing
 
-        p4 = p1.Polar(a3, Math.Abs(d1 / Math.Sin(da)))
-        p5 = p1.Polar(a3 + Math.PI, Math.Abs(d1 / Math.Sin(da)))
+        p4 = p1.Polar(a3, System.Math.Abs(d1 / System.Math.Sin(da)))
+        p5 = p1.Polar(a3 + System.Math.PI, System.Math.Abs(d1 / System.Math.Sin(da)))
 
         Return p4
 
@@ -687,7 +687,7 @@ Public Class General
     ''' </summary>
     Public Shared Function AngleRadians(p2 As gPoint, p1 As gPoint, p3 As gPoint) As Double
 
-        Return Math.Abs(p1.GetAngle(p3) - p1.GetAngle(p2))
+        Return System.Math.Abs(p1.GetAngle(p3) - p1.GetAngle(p2))
 
     End Function
 

@@ -137,7 +137,7 @@ Public Class frmDebugDrawings
         Dim translate As New VectorDraw.Geometry.Matrix()
         ' Stands the top outline upright by a quarter turn about X, then lifts it by 0.075, the
         ' bottom outline's thickness, so the top view sits above the bottom view.
-        translate.RotateXMatrix(Math.PI / 2)
+        translate.RotateXMatrix(System.Math.PI / 2)
         translate.TranslateMatrix(0, 0.075, 0)
         result.ForEach(Sub(f)
                            f.Transformby(translate)

@@ -15,8 +15,8 @@ Public Class Lines
         Dim min As Integer = value
         Dim ind As Integer = 0
         For Each lw As Integer In lineWeights
-            If min > Math.Abs(value - lw) Then
-                min = Math.Abs(value - lw)
+            If min > System.Math.Abs(value - lw) Then
+                min = System.Math.Abs(value - lw)
                 ind = lw
             End If
         Next

@@ -74,7 +74,7 @@ namespace VelmeMex.SourceCode.Tests
 
             // Identifiers are taken line by line, so one spanning a line break is not found.
             var allGuidsInFile = allLines
-                .SelectMany(l => l.ExtractGuids())
+                .SelectMany(l => GuidUtil.ExtractGuids(l))
                 .ToList();
 
             var duplicateGuids = allGuidsInFile

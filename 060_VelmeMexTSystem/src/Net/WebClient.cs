@@ -80,23 +80,11 @@ namespace VelmeMex.TSystem.Net
             }
             catch (WebException ex)
             {
-                switch (ex.Status)
-                {
-                    case WebExceptionStatus.ProtocolError:
-                        return RequestServiceResult.RemoteServerError;
-                    case WebExceptionStatus.NameResolutionFailure:
-                    case WebExceptionStatus.ConnectFailure:
-                    case WebExceptionStatus.Timeout:
-                    case WebExceptionStatus.ProxyNameResolutionFailure:
-                    case WebExceptionStatus.ConnectionClosed:
-                    case WebExceptionStatus.SendFailure:
-                    case WebExceptionStatus.ReceiveFailure:
-                    case WebExceptionStatus.SecureChannelFailure:
-                    case WebExceptionStatus.TrustFailure:
-                        return RequestServiceResult.RemoteServerNotFound;
-                    default:
-                        return RequestServiceResult.Unknown;
-                }
+                // An answer with an error status is the server's error; no answer at all (no
+                // connection, unknown host, time-out, failed TLS) means the server was not reached.
+                if (ex.Status == WebExceptionStatus.ProtocolError || ex.Response is HttpWebResponse)
+                    return RequestServiceResult.RemoteServerError;
+                return RequestServiceResult.RemoteServerNotFound;
             }
             catch (Exception)
             {

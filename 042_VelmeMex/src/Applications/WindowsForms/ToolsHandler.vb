@@ -1,7 +1,6 @@
 Imports System.Collections.Generic
 Imports System.Linq
 Imports VelmeMex.Imaging
-Imports vdControls = VectorDraw.Professional.ControlUtilities
 Imports vdObjects = VectorDraw.Professional.vdObjects
 Imports VelmeMex.Units
 Imports vdFigures = VectorDraw.Professional.vdFigures
@@ -149,7 +148,7 @@ Namespace Applications.WindowsForms
 		''' its Value, and any other tool passes no value. The action runs on the framed control's
 		''' active document.
 		''' </summary>
-		Public Shared Function VDrawToolAction(tool As VelmeMex.WindowsForms.Toolsets.Tool, VDFramed As VectorDraw.Professional.ControlUtilities.vdFramedControl) As Object
+		Public Shared Function VDrawToolAction(tool As VelmeMex.WindowsForms.Toolsets.Tool, VDFramed As vdControls.vdFramedControl) As Object
 			If TypeOf tool Is VelmeMex.WindowsForms.Toolsets.StateButton Then
 				Return VDrawToolAction(tool.Key, VDFramed.BaseControl.ActiveDocument, CType(tool, VelmeMex.WindowsForms.Toolsets.StateButton).Checked)
 			ElseIf TypeOf tool Is VelmeMex.WindowsForms.Toolsets.Combobox Then
@@ -159,7 +158,7 @@ Namespace Applications.WindowsForms
 			End If
 		End Function
 
-		Public Shared Function VDrawToolAction(Command As String, VDFramed As VectorDraw.Professional.ControlUtilities.vdFramedControl) As Object
+		Public Shared Function VDrawToolAction(Command As String, VDFramed As vdControls.vdFramedControl) As Object
 			Return VDrawToolAction(Command, VDFramed.BaseControl.ActiveDocument)
 		End Function
 

@@ -53,11 +53,11 @@ Public Class frmWelcomeScreen
 
         ' Any status other than these three adds no licence button, since there is no Case Else.
         Select Case VelmeMex.Licensing.License.Instance.Status
-            Case Licensing.Status.TRIAL
+            Case Licensing.Status.NotFound
                 Buttons.Add(Me.ButtonActivate)
             Case Licensing.Status.EXPIRED
                 Buttons.Add(Me.ButtonRenew)
-            Case Licensing.Status.ACTIVATED
+            Case Licensing.Status.Ok
                 Buttons.Add(Me.ButtonNewProject)
                 Buttons.Add(Me.ButtonOpenProject)
         End Select

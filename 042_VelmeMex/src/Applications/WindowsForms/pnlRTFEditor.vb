@@ -134,7 +134,7 @@ Partial Public Class pnlRTFEditor
     Public Shadows Event TextChanged(sender As Object, args As EventArgs)
     Private Event UpdateVisualizedToolset(ToolSet As Object, lEnabledOnly As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
     Private Event GetRibbonTool(ToolKey As String, ByRef c As Tool) Implements IHasToolSet.GetTool
-    Public Event FocusRibbonTab() Implements IHasToolSet.FocusRibbonTab
+    Public Event FocusRibbonTab(key As String) Implements IHasToolSet.FocusRibbonTab
 
     Private prePreviewStyle As String
 
@@ -367,14 +367,14 @@ Partial Public Class pnlRTFEditor
     ''' The stored tool state is updated before Action runs, so GetCurrentFont reads the new Checked
     ''' values of Bold, Italics, Underline and Strikethrough.
     ''' </summary>
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _toolSet.UpdateToolState(ToolKey, e)
 
         Action(ToolKey, Nothing)
 
     End Sub
 
-    Private Event DeleteRibbonGroup(ByVal RibbonGroup As VelmeMex.WindowsForms.Toolsets.RibbonGroup) Implements IHasToolSet.DeleteRibbonGroupTools
+    Private Event DeleteRibbonGroup(key As String) Implements IHasToolSet.DeleteRibbonGroupTools
 
 End Class
 End Namespace

@@ -82,7 +82,7 @@ Namespace Drawings.Charts
                     Line.LineTypeScale = Element.LineTypeScale * 5
                     FiguresGroup.AddFigure(Line)
                     ' Uses the same step as DrawTexts, so each line stays level with its label.
-                    InsPoint = InsPoint.Polar(Math.PI / 2, _TextHeight + _Padding)
+                    InsPoint = InsPoint.Polar(System.Math.PI / 2, _TextHeight + _Padding)
                 End If
             Next
         End Sub
@@ -122,7 +122,7 @@ Namespace Drawings.Charts
                                                                            "0", 0)
                     FiguresGroup.AddFigure(Text)
                     Figures.Add(Text)
-                    InsPoint = InsPoint.Polar(Math.PI / 2, _TextHeight + _Padding)
+                    InsPoint = InsPoint.Polar(System.Math.PI / 2, _TextHeight + _Padding)
                 End If
             Next
             Return vdUtil.Figures.GetBoundingBox(Figures)

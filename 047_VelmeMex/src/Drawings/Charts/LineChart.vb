@@ -198,7 +198,7 @@ Namespace Drawings.Charts
 
                 Dim vT As VectorDraw.Professional.vdFigures.vdText
                 vT = Document.CreateText(True, _Title, rPoint.TogPoint, _TitleHeight, 0, Constants.PenColors.ByLayer, VectorDraw.Professional.Constants.VdConstHorJust.vdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.vdTextVerBottom)
-                _FiguresGroup.AddFigure(vT)
+                _fGroup.AddFigure(vT)
 
             End If
 

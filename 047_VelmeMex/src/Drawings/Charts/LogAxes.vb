@@ -182,7 +182,7 @@ Namespace Drawings.Charts
         Public Overrides Sub Draw(ByVal Document As Drawings.Document)
 
             ' Clear figures on document
-            _FiguresGroup.ClearFigures()
+            _fGroup.ClearFigures()
 
             Dim colorLightGray As New Drawing.Color
             colorLightGray = Drawing.Color.FromArgb(230, 230, 230)
@@ -204,7 +204,7 @@ Namespace Drawings.Charts
             Dim nXCur As Double = _XMin
             ' There is no X grid when XMin ≤ 0. Each pass moves up one decade.
             Do While nXCur > 0 AndAlso nXCur <= _XMax
-                Dim nXCurLog As Double = Math.Log10(nXCur)
+                Dim nXCurLog As Double = System.Math.Log10(nXCur)
                 ' Int floors toward negative infinity, which small values need. XMin 0.5 gives
                 ' Int(-0.301) = -1, decade 0.1, and lines from 0.5 to 1.0.
                 Dim nXCurIntLog As Double = Int(nXCurLog)
@@ -247,7 +247,7 @@ Namespace Drawings.Charts
 
             Dim nYCur As Double = _YMin
             Do While nYCur > 0 AndAlso nYCur <= _YMax
-                Dim nYCurLog As Double = Math.Log10(nYCur)
+                Dim nYCurLog As Double = System.Math.Log10(nYCur)
                 Dim nYCurIntLog As Double = Int(nYCurLog)
                 Dim nYCurIntPow As Double = 10 ^ nYCurIntLog
                 For j As Integer = 1 To 10
@@ -303,14 +303,14 @@ Namespace Drawings.Charts
 
             ' Below the value labels: two paddings plus the value text height under the axis.
             Dim p As New VelmeMex.Geometry.Point(_Width / 2, -_TextPadding * 2 - _AxesValuesTextHeight)
-            _FiguresGroup.AddFigure(Document.CreateText(True, XAxisLabel, p.TogPoint, _AxesLabelsTextHeight, 0, _PenColor, VectorDraw.Professional.Constants.VdConstHorJust.vdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.vdTextVerTop))
+            _fGroup.AddFigure(Document.CreateText(True, XAxisLabel, p.TogPoint, _AxesLabelsTextHeight, 0, _PenColor, VectorDraw.Professional.Constants.VdConstHorJust.vdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.vdTextVerTop))
 
             Dim p1 As New VelmeMex.Geometry.Point(-_TextPadding * 2 - _AxesLabelsTextHeight * 1.8, _Height / 2)
             Dim vText As VectorDraw.Professional.vdFigures.vdText
             vText = Document.CreateText(True, YAxisLabel, p1.TogPoint, _AxesLabelsTextHeight, 0, Constants.PenColors.Black, VectorDraw.Professional.Constants.VdConstHorJust.vdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.vdTextVerCen)
             ' A quarter turn, so the Y label reads bottom to top.
             vText.Rotation = PI / 2
-            _FiguresGroup.AddFigure(vText)
+            _fGroup.AddFigure(vText)
 
 
         End Sub

@@ -60,7 +60,7 @@ Namespace Drawings.Charts
 
         Public Overrides Sub Draw(ByVal Document As Drawings.Document)
 
-            _FiguresGroup.ClearFigures()
+            _fGroup.ClearFigures()
 
             Dim circle As VectorDraw.Professional.vdFigures.vdCircle
             ' Created with the ByLayer colour, which the next line replaces with the mark's pen
@@ -93,7 +93,7 @@ Namespace Drawings.Charts
             End If
 
             ' Add figure to the group
-            _FiguresGroup.AddFigure(circle)
+            _fGroup.AddFigure(circle)
 
             If Not _TextOnCenter = "" Then
 
@@ -101,7 +101,7 @@ Namespace Drawings.Charts
                 ' Text height is 1.2 × radius, e.g. 0.6 for the default radius 0.5. It is centred
                 ' both ways on the point, in the pen colour.
                 vT = Document.CreateText(True, _TextOnCenter, _PointOnchart.TogPoint, 1.2 * _Radius, 0, _PenColor, VectorDraw.Professional.Constants.VdConstHorJust.vdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.vdTextVerCen)
-                _FiguresGroup.AddFigure(vT)
+                _fGroup.AddFigure(vT)
 
             End If
 

@@ -189,12 +189,12 @@ Public Class Prepare
         Dim MyPrintSettings = New Settings()
         Dim sLandscape As String = "portrait"
         If Landscape Then
-            MyPrintSettings.PaperWidth = Drawings.Paper.A4Landscape.Width_mm
-            MyPrintSettings.PaperHeight = Drawings.Paper.A4Landscape.Height_mm
+            MyPrintSettings.PaperWidth = Printing.Paper.A4Landscape.Width_mm
+            MyPrintSettings.PaperHeight = Printing.Paper.A4Landscape.Height_mm
             sLandscape = "landscape"
         Else
-            MyPrintSettings.PaperWidth = Drawings.Paper.A4Portrait.Width_mm
-            MyPrintSettings.PaperHeight = Drawings.Paper.A4Portrait.Height_mm
+            MyPrintSettings.PaperWidth = Printing.Paper.A4Portrait.Width_mm
+            MyPrintSettings.PaperHeight = Printing.Paper.A4Portrait.Height_mm
         End If
         Dim FormFileFullPath = ""
         Dim ExecutingFolder As String = VelmeMex.Applications.Application.Current.ExecutingFolder

@@ -6,5 +6,7 @@ Public Enum ArrowTipType
     TwoLines
     FilledTriangle
     EmptyTriangle
+    ''' <summary>The two-lines tip: the body runs up to the tip point.</summary>
+    LineArrow = TwoLines
 End Enum
 End Namespace

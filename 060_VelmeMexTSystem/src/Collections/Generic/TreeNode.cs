@@ -33,5 +33,20 @@ namespace VelmeMex.TSystem.Collections.Generic
         Children.Add(child);
       }
     }
+
+    /// <summary>
+    /// This node and every node below it, each parent before its children.
+    /// </summary>
+    public IEnumerable<TreeNode<T>> Flatten()
+    {
+      var stack = new Stack<TreeNode<T>>();
+      stack.Push(this);
+      while (stack.Count > 0)
+      {
+        var node = stack.Pop();
+        yield return node;
+        for (int i = node.Children.Count - 1; i >= 0; i--) stack.Push(node.Children[i]);
+      }
+    }
   }
 }

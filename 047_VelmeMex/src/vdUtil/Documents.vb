@@ -1,0 +1,131 @@
+Imports System.Drawing
+Imports VectorDraw.Geometry
+Imports VectorDraw.Professional.Constants
+Imports VectorDraw.Professional.vdFigures
+Imports VectorDraw.Professional.vdObjects
+Imports VectorDraw.Professional.vdPrimaries
+Imports PenColors = VelmeMex.Drawings.Constants.PenColors
+Imports LineTypes = VelmeMex.Drawings.Constants.LineTypes
+
+Namespace vdUtil
+''' <summary>
+''' Helpers that add figures to a document's active layout, as the block helpers of Blocks add them
+''' to a block, and that draw a document into an image.
+''' </summary>
+Public Class Documents
+
+    ''' <summary>
+    ''' Ties the figure to the document with its defaults and adds it to the active layout. A
+    ''' non-empty layer name puts it on that layer, created when missing.
+    ''' </summary>
+    Public Shared Sub AddEntityToDocument(Figure As vdFigure, Document As vdDocument, Optional sLayer As String = "")
+        If Figure.Document Is Nothing Then
+            Figure.SetUnRegisterDocument(Document)
+            Figure.setDocumentDefaults()
+        End If
+        If Not String.IsNullOrWhiteSpace(sLayer) Then Figure.Layer = Document.Layers.Add(sLayer)
+        Document.ActiveLayOut.Entities.AddItem(Figure)
+    End Sub
+
+    Public Shared Function AddTextToDocument(Document As vdDocument,
+                                             sText As String,
+                                             InsertionPoint As gPoint,
+                                             Height As Double,
+                                             Optional PenWidth As Double = 0,
+                                             Optional PenColor As PenColors = PenColors.ByLayer,
+                                             Optional HorJustify As VdConstHorJust = VdConstHorJust.VdTextHorLeft,
+                                             Optional VerJustify As VdConstVerJust = VdConstVerJust.VdTextVerBaseLine,
+                                             Optional sLayer As String = "") As vdText
+        Dim txt As New vdText()
+        txt.SetUnRegisterDocument(Document)
+        txt.setDocumentDefaults()
+        txt.TextString = If(sText, "")
+        txt.InsertionPoint = InsertionPoint
+        txt.Height = Height
+        txt.PenWidth = PenWidth
+        txt.HorJustify = HorJustify
+        txt.VerJustify = VerJustify
+        SetPenColor(txt, PenColor)
+        AddEntityToDocument(txt, Document, sLayer)
+        Return txt
+    End Function
+
+    Public Shared Function AddLineToDocument(Document As vdDocument,
+                                             PenColor As PenColors,
+                                             PenWidth As Single,
+                                             sLayer As String,
+                                             StartPoint As gPoint,
+                                             EndPoint As gPoint,
+                                             Optional LineType As LineTypes = LineTypes.SOLID) As vdLine
+        Dim line As New vdLine(StartPoint, EndPoint)
+        line.SetUnRegisterDocument(Document)
+        line.setDocumentDefaults()
+        SetPenColor(line, PenColor)
+        ' A pen width of zero or less leaves the width set by the document defaults.
+        If PenWidth > 0 Then line.PenWidth = PenWidth
+        Select Case LineType
+            Case LineTypes.DASHED
+                line.LineType = Document.LineTypes.Add("DASHED")
+            Case Else
+                line.LineType = Document.LineTypes.Add("SOLID")
+        End Select
+        AddEntityToDocument(line, Document, sLayer)
+        Return line
+    End Function
+
+    ''' <summary>
+    ''' Draws the figures of the active layout into a Width x Height image on BackColor, each as the
+    ''' lines through its definition points. The drawing is fitted to the image with Margin (a
+    ''' fraction of the image) on every side, keeping its proportions unless Stretch. With
+    ''' ZoomExtents the document's view is also zoomed to its extents.
+    ''' </summary>
+    Public Shared Function DocumentToImage(Document As vdDocument,
+                                           BackColor As Color,
+                                           Width As Integer,
+                                           Height As Integer,
+                                           Optional ZoomExtents As Boolean = False,
+                                           Optional Stretch As Boolean = False,
+                                           Optional Margin As Double = 0) As Image
+        If ZoomExtents Then Document.ZoomExtents()
+        Dim bmp As New Bitmap(System.Math.Max(1, Width), System.Math.Max(1, Height))
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(BackColor)
+            Dim box As Box = Document.ActiveLayOut.Entities.GetBoundingBox()
+            If box.IsEmpty Then Return bmp
+            Dim mx As Double = bmp.Width * Margin, my As Double = bmp.Height * Margin
+            Dim w As Double = System.Math.Max(box.Width, 0.000000001), h As Double = System.Math.Max(box.Height, 0.000000001)
+            Dim sx As Double = (bmp.Width - 2 * mx) / w, sy As Double = (bmp.Height - 2 * my) / h
+            If Not Stretch Then
+                sx = System.Math.Min(sx, sy)
+                sy = sx
+            End If
+            Dim toPixel = Function(p As gPoint) New PointF(CSng(mx + (p.x - box.Min.x) * sx), CSng(bmp.Height - my - (p.y - box.Min.y) * sy))
+            For Each f As vdFigure In Document.ActiveLayOut.Entities
+                If Not f.Visible Then Continue For
+                Dim pts = f.GetDefinitionPoints().Cast(Of gPoint)().Select(toPixel).ToArray()
+                Dim c As Color = If(f.PenColor.IsForGround OrElse f.PenColor.ByLayer OrElse f.PenColor.ByBlock, If(BackColor.GetBrightness() > 0.5, Color.Black, Color.White), f.PenColor.SystemColor)
+                Using pen As New Pen(c)
+                    If pts.Length > 1 Then
+                        g.DrawLines(pen, pts)
+                    ElseIf pts.Length = 1 Then
+                        g.DrawRectangle(pen, pts(0).X, pts(0).Y, 1, 1)
+                    End If
+                End Using
+            Next
+        End Using
+        Return bmp
+    End Function
+
+    Private Shared Sub SetPenColor(fig As vdFigure, PenColor As PenColors)
+        Select Case PenColor
+            Case PenColors.ByLayer
+                fig.PenColor.ByLayer = True
+            Case PenColors.ByBlock
+                fig.PenColor.ByBlock = True
+            Case Else
+                fig.PenColor.ColorIndex = PenColor
+        End Select
+    End Sub
+
+End Class
+End Namespace
