@@ -31,7 +31,7 @@ Partial Public Class Polyline
     Public ReadOnly Property TabulatedVertexes As String
         Get
             Return New TSystem.Text.Table(Of Vertex)(Me.Vertexes _
-                                                  , {"X", "Y", "Z"}).ToString()
+                                                  , {"X", "Y", "Z"}).Stringify()
         End Get
     End Property
 #End Region

@@ -71,7 +71,7 @@ Public Class NumericWithButton
             ' Reads the inner edit box from UpDownBase's private field; returns Nothing if that
             ' field is not found.
             Dim T As Type = GetType(UpDownBase)
-            Dim fields() As System.Reflection.FieldInfo = T.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            Dim fields() As System.Reflection.FieldInfo = T.GetFields(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
             If Not fields Is Nothing Then
                 For Each field As System.Reflection.FieldInfo In fields
                     If field.Name = "upDownEdit" Then

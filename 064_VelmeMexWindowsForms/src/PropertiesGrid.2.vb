@@ -198,9 +198,9 @@ Partial Public Class PropertiesGrid
     End Sub
 
     Private Function GetValidationIcon(propertyValidation As ValidationResult) As Image
-        Dim lIconsDict As New Dictionary(Of ValidationResultStatus, String) From {{ValidationResultStatus.Success, "Overlays/led_green_on_small.png"},
-                                                                                  {ValidationResultStatus.Hidden, String.Empty},
-                                                                                  {ValidationResultStatus.Failure, "Overlays/led_red_on_small.png"},
+        Dim lIconsDict As New Dictionary(Of ValidationResultStatus, String) From {{ValidationResultStatus.PassWithNotification, "Overlays/led_green_on_small.png"},
+                                                                                  {ValidationResultStatus.PassWithoutNotification, String.Empty},
+                                                                                  {ValidationResultStatus.Fail, "Overlays/led_red_on_small.png"},
                                                                                   {ValidationResultStatus.Warning, "Overlays/led_pink_on_small.png"}}
         ' A status missing from the map throws KeyNotFoundException. Hidden maps to an empty key
         ' and so shows no icon.

@@ -48,6 +48,8 @@ Partial Public Class PropertiesGrid
 		MultilineText = 10
 		URL = 11
 		ObjectList = 12
+		EnumComboBox = 13
+		Picture = 14
 		''' <summary>
 		''' SetProperties treats Undefined as "leave the editor type unchanged".
 		''' </summary>
@@ -108,7 +110,7 @@ Partial Public Class PropertiesGrid
 	End Sub
 
 	Private Sub ultraTree1_KeyDown(sender As Object, e As KeyEventArgs) Handles ultraTree1.KeyDown
-		Dim _Tree = DirectCast(sender, UltraTree)
+		Dim _Tree = DirectCast(sender, Global.Infragistics.Win.UltraWinTree.UltraTree)
 		If _Tree.ActiveNode Is Nothing Then Return
 		If _Tree.ActiveCell Is Nothing Then Return
 		' Return toggles editing. In edit mode it commits the node and ends the edit without
@@ -647,7 +649,7 @@ Partial Public Class PropertiesGrid
 				' Returns a new array on each call. Changing the array does not change the
 				' collection.
 				Dim list As New List(Of PropData)
-				For Each item In _SubProperties
+				For Each item As PropData In _SubProperties
 					list.Add(item)
 				Next
 				Return list.ToArray

@@ -1322,7 +1322,7 @@ Partial Public Class XGrid
 
     Private Sub _Grid_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles _Grid.MouseUp
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
-            RaiseEvent RightClick(TryCast(sender, XControl))
+            RaiseEvent RightClick(TryCast(sender, XControl), Nothing)
         End If
     End Sub
 

@@ -126,7 +126,7 @@ Public Class XLabel
 
       ' Merging happens before the unit is filled in, so the merge text can carry the %unit%
       ' placeholder. When no unit is known, the placeholder stays.
-      If _MergeText <> "" Then _Label.Text = _MergeText.Merge({_Label.Text})
+      If _MergeText <> "" Then _Label.Text = Merge(_MergeText, _Label.Text)
       If _Label.Text.ToLowerInvariant.Contains("%unit%") And _Unit <> "" Then _Label.Text = _Label.Text.Replace("%unit%", _Unit)
     End If
 

@@ -159,8 +159,9 @@ namespace Infragistics.Win.UltraWinEditors
     public delegate void SpinButtonClickEventHandler(object sender, SpinButtonClickEventArgs e);
 
     /// <summary>A text box with a value, buttons and an embeddable editor.</summary>
-    public class UltraTextEditor : TextBox
+    public class UltraTextEditor : TextBox, IProvidesEmbeddableEditor
     {
+        EmbeddableEditorBase IProvidesEmbeddableEditor.Editor { get { return _editor; } }
         readonly EditorWithText _editor = new EditorWithText();
         public UltraTextEditor() { _editor.ButtonsRight.Owner = this; _editor.ButtonsLeft.Owner = this; _editor.ExternalControl = this; }
         public EditorWithText Editor { get { return _editor; } }
@@ -209,8 +210,11 @@ namespace Infragistics.Win.UltraWinEditors
     public enum NumericType { Integer, Double, Decimal }
 
     /// <summary>A combo box holding a value list.</summary>
-    public class UltraComboEditor : ComboBox
+    public class UltraComboEditor : ComboBox, IProvidesEmbeddableEditor
     {
+        EditorWithCombo _comboEditor;
+        /// <summary>The editor a tree or grid cell uses: a combo over this control's list.</summary>
+        public EmbeddableEditorBase Editor { get { if (_comboEditor == null) { _comboEditor = new EditorWithCombo { ValueList = _list, ExternalControl = this }; } return _comboEditor; } }
         public UltraComboEditor() { base.DropDownStyle = ComboBoxStyle.DropDownList; }
         readonly ValueList _list = new ValueList();
         public ValueListItemsCollection Items2 { get { return _list.ValueListItems; } }

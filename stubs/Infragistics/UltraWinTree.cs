@@ -198,7 +198,7 @@ namespace Infragistics.Win.UltraWinTree
         public AllowCellEdit AllowEdit { get; set; }
         public object EditorComponent { get; set; }
         public EmbeddableEditorBase Editor { get; set; }
-        public EmbeddableEditorBase EditorResolved { get { return Editor ?? Column.Editor ?? (_editor = _editor ?? new EditorWithText()); } }
+        public EmbeddableEditorBase EditorResolved { get { return Editor ?? (EditorComponent as IProvidesEmbeddableEditor)?.Editor ?? (Column.EditorComponent as IProvidesEmbeddableEditor)?.Editor ?? Column.Editor ?? (_editor = _editor ?? new EditorWithText()); } }
         EmbeddableEditorBase _editor;
         public object EditorComponentResolved { get { return EditorComponent ?? Column.EditorComponent; } }
         public IValueList ValueList { get; set; }
@@ -317,6 +317,8 @@ namespace Infragistics.Win.UltraWinTree
         public EmbeddableEditorBase EditorResolved { get { return _editor ?? (_editor = new EditorWithText()); } }
         /// <summary>Ends editing of whichever of the node's cells is being edited.</summary>
         public void EndCellEdit(bool cancel) { foreach (var c in Cells) if (c.IsInEditMode) { if (Control != null) Control.ExitCellEdit(c, cancel); else c.IsInEditMode = false; } }
+        /// <summary>Commits the edit of the node's cell being edited; true when nothing is left pending.</summary>
+        public bool Update() { foreach (var c in Cells) if (c.IsInEditMode) c.Node.Control?.CommitCellEdit(c); return true; }
         public void BringIntoView() { Control?.EnsureVisible(this); }
         public void BringIntoView(bool includeChildren) { BringIntoView(); }
         public void ExpandAll() { Expanded = true; foreach (var n in Nodes) n.ExpandAll(); }
@@ -357,6 +359,7 @@ namespace Infragistics.Win.UltraWinTree
         public UltraTreeNode Add(UltraTreeNode node) { Insert(_nodes.Count, node); return node; }
         public void AddRange(UltraTreeNode[] nodes) { foreach (var n in nodes) Add(n); }
         public UltraTreeNode Insert(int index, string key, string text) { var n = new UltraTreeNode(key, text); Insert(index, n); return n; }
+        public UltraTreeNode Insert(int index, string key) { return Insert(index, key, key); }
         public void Insert(int index, UltraTreeNode node)
         {
             node.ParentNodesCollection?.RemoveSilently(node);
@@ -642,6 +645,11 @@ namespace Infragistics.Win.UltraWinTree
             cell.IsInEditMode = true;
             AfterCellEnterEditMode?.Invoke(this, new NodeEventArgs(cell.Node));
             return true;
+        }
+        internal void CommitCellEdit(UltraTreeNodeCell cell)
+        {
+            var editor = cell.EditorResolved;
+            if (editor != null && editor.Value != null && !Equals(editor.Value, cell.Value)) cell.Value = editor.Value;
         }
         internal bool ExitCellEdit(UltraTreeNodeCell cell, bool cancel)
         {

@@ -33,7 +33,7 @@ namespace VectorDraw.Professional.vdCollections
 
     /// <summary>Figures of a layout, block or selection.</summary>
     [Serializable]
-    public class vdEntities : vdArray<vdFigure>
+    public partial class vdEntities : vdArray<vdFigure>
     {
         public vdEntities() { }
         public vdEntities(IEnumerable<vdFigure> items) : base(items) { }
@@ -67,7 +67,7 @@ namespace VectorDraw.Professional.vdCollections
 
     /// <summary>A named set of picked figures.</summary>
     [Serializable]
-    public class vdSelection : vdEntities
+    public partial class vdSelection : vdEntities
     {
         public enum AddItemCheck
         {
@@ -128,7 +128,7 @@ namespace VectorDraw.Professional.vdCollections
     }
 
     [Serializable]
-    public class vdBlocks : vdNamedCollection<vdBlock>
+    public partial class vdBlocks : vdNamedCollection<vdBlock>
     {
         public vdBlocks() : base(b => b.Name) { }
         public vdBlock Add(string name)
@@ -163,7 +163,7 @@ namespace VectorDraw.Professional.vdCollections
     }
 
     [Serializable]
-    public class vdImageDefs : vdNamedCollection<vdImageDef>
+    public partial class vdImageDefs : vdNamedCollection<vdImageDef>
     {
         public vdImageDefs() : base(i => i.Name) { }
     }

@@ -16,7 +16,7 @@ namespace VectorDraw.Professional.vdObjects
 {
     /// <summary>A model or paper space: its figures and view.</summary>
     [Serializable]
-    public class vdLayout : vdPrimary
+    public partial class vdLayout : vdPrimary
     {
         public vdLayout() { }
         public vdLayout(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; ActiveAction = new VectorDraw.Professional.Actions.ActionManager(this); }
@@ -58,7 +58,7 @@ namespace VectorDraw.Professional.vdObjects
 
     /// <summary>The drawing document.</summary>
     [Serializable]
-    public class vdDocument : vdPrimary
+    public partial class vdDocument : vdPrimary
     {
         public vdDocument()
         {
@@ -81,9 +81,9 @@ namespace VectorDraw.Professional.vdObjects
         public vdImageDefs Images { get; private set; }
         public vdSelections Selections { get; private set; }
         public vdArray<vdGroup> Groups { get; private set; } = new vdArray<vdGroup>();
-        public Dictionary<string, object> TextStyles { get; } = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-        public Dictionary<string, object> DimStyles { get; } = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-        public List<Color> Palette { get; } = new List<Color> { Color.Black, Color.Red, Color.Yellow, Color.Green, Color.Cyan, Color.Blue, Color.Magenta, Color.White };
+        public vdTextStyles TextStyles { get; } = new vdTextStyles();
+        public vdDimstyles DimStyles { get; } = new vdDimstyles();
+        public vdPalette Palette { get; } = new vdPalette { Color.Black, Color.Red, Color.Yellow, Color.Green, Color.Cyan, Color.Blue, Color.Magenta, Color.White };
         public vdRenderGlobalProperties GlobalRenderProperties { get; } = new vdRenderGlobalProperties();
         public Color Background { get; set; } = Color.White;
         public bool ShowUCSAxis { get; set; }
@@ -92,7 +92,7 @@ namespace VectorDraw.Professional.vdObjects
         public bool UndoHistoryEnabled { get; set; } = true;
         public bool IsModified { get; set; }
         public object Tag2 { get; set; }
-        public Size ImageSaveSize { get; set; } = new Size(800, 600);
+        public int ImageSaveSize { get; set; } = 800;
 
         /// <summary>Starts an empty drawing: one model layout, layer "0", the SOLID line type.</summary>
         public void New()

@@ -1,11 +1,20 @@
-// Stand-in for parts of the VectorDraw CAD engine that 047_VelmeMex (Drawings) calls:
-// vdObjects.vdPrint (a layout's print settings: it keeps the paper, orientation and window the
-// code sets; nothing is printed) and vdxFcnv.ConversionUtilities (the DWG reader/writer: a
-// "DWG" here is a drawing in the stand-in's own plain format, see DrawingFile).
+// Stand-in for the parts of the VectorDraw CAD engine that 047_VelmeMex (Drawings) calls, beside
+// the rest of the stand-in: vdObjects.vdPrint (a layout's print settings: it keeps the paper,
+// orientation and window the code sets; nothing is printed), vdxFcnv.ConversionUtilities (the DWG
+// reader/writer: a "DWG" here is a drawing in the stand-in's own plain format, see DrawingFile),
+// text and dimension styles, the palette, and the members of figures, blocks, layouts and the
+// document that the drawings code uses. Geometry (fillets, sweeps, point-in-triangle, reversal)
+// is computed for real; rendering to a Graphics draws each figure as lines through its points.
 using System;
+using System.Collections.Generic;
+using System.Drawing;
 using System.IO;
+using System.Linq;
 using VectorDraw.Geometry;
+using VectorDraw.Professional.vdCollections;
+using VectorDraw.Professional.vdFigures;
 using VectorDraw.Professional.vdObjects;
+using VectorDraw.Professional.vdPrimaries;
 
 namespace VectorDraw.Professional.vdObjects
 {
@@ -61,6 +70,591 @@ namespace vdxFcnv
             }
             catch (IOException) { return false; }
             finally { try { File.Delete(temp); } catch (IOException) { } }
+        }
+    }
+}
+
+namespace VectorDraw.Geometry
+{
+    public partial class Box
+    {
+        public double ZMin { get { return _min.z; } set { _min.z = value; } }
+        public double ZMax { get { return _max.z; } set { _max.z = value; } }
+
+        /// <summary>Grows the box by d on every side (x and y); an empty box stays empty.</summary>
+        public void ExpandBy(double d)
+        {
+            if (IsEmpty) return;
+            _min.x -= d; _min.y -= d; _max.x += d; _max.y += d;
+        }
+    }
+
+    public partial class gTriangle
+    {
+        /// <summary>True when the point lies inside the triangle or on its edges, seen in plan (x, y).</summary>
+        public bool IsPointInThis(gPoint p)
+        {
+            double d1 = Side(p, P1, P2), d2 = Side(p, P2, P3), d3 = Side(p, P3, P1);
+            bool hasNeg = d1 < -1e-12 || d2 < -1e-12 || d3 < -1e-12;
+            bool hasPos = d1 > 1e-12 || d2 > 1e-12 || d3 > 1e-12;
+            return !(hasNeg && hasPos);
+        }
+        private static double Side(gPoint p, gPoint a, gPoint b) { return (p.x - b.x) * (a.y - b.y) - (a.x - b.x) * (p.y - b.y); }
+    }
+}
+
+namespace VectorDraw.Professional.vdObjects
+{
+    /// <summary>A handle number as the engine passes it to FindFromHandle.</summary>
+    [Serializable]
+    public class vdHandle
+    {
+        public vdHandle(long value) { Value = value; }
+        public long Value { get; }
+    }
+
+    /// <summary>The document's palette: its colours, and the background and foreground colours.</summary>
+    [Serializable]
+    public class vdPalette : List<Color>
+    {
+        public Color Background { get; set; } = Color.White;
+        public Color Forground { get; set; } = Color.Black;
+    }
+
+    [Serializable]
+    public class vdTextStyle : vdPrimary
+    {
+        public vdTextStyle() { }
+        public vdTextStyle(string name) { Name = name; }
+        public string Name { get; set; } = "";
+        public string FontFile { get; set; } = "Arial";
+        public double Height { get; set; }
+        public bool Bold { get; set; }
+        public bool Italic { get; set; }
+        public double WidthFactor { get; set; } = 1;
+        public override string ToString() { return Name; }
+    }
+
+    /// <summary>Text styles by name; a new set holds "Standard".</summary>
+    [Serializable]
+    public class vdTextStyles : vdNamedCollection<vdTextStyle>
+    {
+        public vdTextStyles() : base(t => t.Name) { Add("Standard"); }
+        public vdTextStyle Standard { get { return FindName("Standard") ?? Add("Standard"); } }
+        /// <summary>Adds a style with this name, or returns the one already there.</summary>
+        public vdTextStyle Add(string name)
+        {
+            var t = FindName(name);
+            if (t != null) return t;
+            t = new vdTextStyle(name);
+            AddItem(t);
+            return t;
+        }
+    }
+
+    [Serializable]
+    public class vdDimstyle : vdPrimary
+    {
+        public vdDimstyle() { }
+        public vdDimstyle(string name) { Name = name; }
+        public string Name { get; set; } = "";
+        public double TextHeight { get; set; } = 1;
+        public double ArrowSize { get; set; } = 1;
+        public override string ToString() { return Name; }
+    }
+
+    /// <summary>Dimension styles by name; a new set holds "Standard".</summary>
+    [Serializable]
+    public class vdDimstyles : vdNamedCollection<vdDimstyle>
+    {
+        public vdDimstyles() : base(d => d.Name) { Add("Standard"); }
+        public vdDimstyle Standard { get { return FindName("Standard") ?? Add("Standard"); } }
+        public vdDimstyle Add(string name)
+        {
+            var d = FindName(name);
+            if (d != null) return d;
+            d = new vdDimstyle(name);
+            AddItem(d);
+            return d;
+        }
+    }
+
+    /// <summary>Commands run on the document as a user would type them.</summary>
+    public partial class vdCommandAction
+    {
+        private readonly vdDocument _doc;
+        internal vdCommandAction(vdDocument doc) { _doc = doc; }
+
+        /// <summary>"ALL" selects every figure of the active layout into the selection VDRAW_PREVIOUS_SELSET.</summary>
+        public void CmdSelect(string what)
+        {
+            var sel = _doc.Selections.Add("VDRAW_PREVIOUS_SELSET");
+            sel.Clear();
+            if (string.Equals(what, "ALL", StringComparison.OrdinalIgnoreCase))
+                foreach (var f in _doc.ActiveLayOut.Entities) sel.AddItem(f, true, vdSelection.AddItemCheck.Nochecking);
+        }
+    }
+
+    public partial class vdCommandAction
+    {
+        /// <summary>
+        /// Adds to the model a copy of the polyline moved sideways by dist towards the side
+        /// point: each straight segment is offset and consecutive offsets are joined where their
+        /// lines meet. False for a polyline of fewer than two points or a side point on it.
+        /// </summary>
+        public bool CmdOffset(vdPolyline pline, double dist, gPoint side)
+        {
+            if (pline == null || side == null) return false;
+            var pts = pline.VertexList.Select(v => new gPoint(v)).ToList();
+            for (int i = pts.Count - 1; i > 0; i--) if (pts[i].Distance2D(pts[i - 1]) < 1e-12) pts.RemoveAt(i);
+            bool closed = pline.IsClosed && pts.Count > 2;
+            if (closed && pts[0].Distance2D(pts[pts.Count - 1]) < 1e-12) pts.RemoveAt(pts.Count - 1);
+            if (pts.Count < 2) return false;
+            // Side of the first segment the point lies on: +1 left, -1 right.
+            double cr = (pts[1].x - pts[0].x) * (side.y - pts[0].y) - (pts[1].y - pts[0].y) * (side.x - pts[0].x);
+            if (Math.Abs(cr) < 1e-12) return false;
+            double sgn = cr > 0 ? 1 : -1;
+            int nseg = closed ? pts.Count : pts.Count - 1;
+            var segs = new List<gPoint[]>();
+            for (int i = 0; i < nseg; i++)
+            {
+                gPoint a = pts[i], b = pts[(i + 1) % pts.Count];
+                double len = a.Distance2D(b), nx = -(b.y - a.y) / len * sgn * dist, ny = (b.x - a.x) / len * sgn * dist;
+                segs.Add(new[] { new gPoint(a.x + nx, a.y + ny, a.z), new gPoint(b.x + nx, b.y + ny, b.z) });
+            }
+            var res = new Vertexes();
+            for (int i = 0; i < segs.Count; i++)
+            {
+                if (i == 0 && !closed) { res.Add(new Vertex(segs[0][0])); continue; }
+                var prev = segs[(i - 1 + segs.Count) % segs.Count]; var cur = segs[i];
+                res.Add(new Vertex(Meet(prev[0], prev[1], cur[0], cur[1]) ?? cur[0]));
+            }
+            if (!closed) res.Add(new Vertex(segs[segs.Count - 1][1]));
+            var off = new vdPolyline(_doc, res) { Flag = pline.Flag };
+            _doc.Model.Entities.AddItem(off);
+            return true;
+        }
+
+        private static gPoint Meet(gPoint a1, gPoint a2, gPoint b1, gPoint b2)
+        {
+            double d = (a2.x - a1.x) * (b2.y - b1.y) - (a2.y - a1.y) * (b2.x - b1.x);
+            if (Math.Abs(d) < 1e-12) return null;
+            double t = ((b1.x - a1.x) * (b2.y - b1.y) - (b1.y - a1.y) * (b2.x - b1.x)) / d;
+            return new gPoint(a1.x + t * (a2.x - a1.x), a1.y + t * (a2.y - a1.y), a1.z);
+        }
+    }
+
+    /// <summary>Asks the user to pick on screen; the stand-in has no one to pick, so nothing is picked.</summary>
+    public class vdActionUtility
+    {
+        public StatusCode getUserEntity(ref vdFigure figure, ref gPoint pickPoint)
+        {
+            figure = null;
+            pickPoint = null;
+            return StatusCode.Cancel;
+        }
+    }
+
+    public enum StatusCode { Success = 0, Cancel = 1 }
+
+    public partial class vdDocument
+    {
+        public vdCommandAction CommandAction { get { return new vdCommandAction(this); } }
+        public vdActionUtility ActionUtility { get; } = new vdActionUtility();
+
+        /// <summary>Empties the document, as New.</summary>
+        public void ClearAll() { New(); }
+
+        /// <summary>Makes sure layer "0", the SOLID line type and the Standard styles exist.</summary>
+        public void EnsureDefaults()
+        {
+            if (Layers.FindName("0") == null) Layers.Add("0");
+            LineTypes.Add("SOLID");
+            TextStyles.Add("Standard");
+            DimStyles.Add("Standard");
+        }
+
+        public void ClearLayoutEntities(vdLayout layout) { (layout ?? Model).Entities.RemoveAll(); }
+
+        /// <summary>The object with the handle, when it is of the given type (or any type for null).</summary>
+        public vdPrimary FindFromHandle(vdHandle handle, Type type)
+        {
+            if (handle == null) return null;
+            var o = FindFromHandle(handle.Value);
+            return o != null && (type == null || type.IsInstanceOfType(o)) ? o : null;
+        }
+
+        /// <summary>Writes the document as SaveAs does; the format name is not used, the stand-in has one format.</summary>
+        public bool SaveAs(string fileName, object options, string format) { return SaveAs(fileName); }
+
+        /// <summary>The document written to a stream, positioned at its start.</summary>
+        public MemoryStream ToStream(bool compressed)
+        {
+            string temp = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".vdml");
+            string keep = FileName;
+            try
+            {
+                VectorDraw.Professional.Internal.DrawingFile.Write(this, temp);
+                var ms = new MemoryStream(File.ReadAllBytes(temp));
+                return ms;
+            }
+            finally { FileName = keep; try { File.Delete(temp); } catch (IOException) { } }
+        }
+
+        /// <summary>Reads a document written by ToStream; false when the stream is not a drawing.</summary>
+        public bool LoadFromMemory(MemoryStream stream, bool compressed)
+        {
+            if (stream == null) return false;
+            string temp = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".vdml");
+            try
+            {
+                File.WriteAllBytes(temp, stream.ToArray());
+                bool ok = Open(temp);
+                FileName = "";
+                return ok;
+            }
+            finally { try { File.Delete(temp); } catch (IOException) { } }
+        }
+    }
+
+    public partial class vdLayout
+    {
+        /// <summary>World to view: the view centre moved to the origin.</summary>
+        public Matrix World2ViewMatrix
+        {
+            get { var m = new Matrix(); m.TranslateMatrix(-ViewCenter.x, -ViewCenter.y, -ViewCenter.z); return m; }
+        }
+
+        /// <summary>Draws the figures inside the box (view coordinates) into a width x height area of g.</summary>
+        public void RenderToGraphics(Graphics g, Box box, int width, int height)
+        {
+            if (g == null || box == null || box.IsEmpty) return;
+            Matrix toView = World2ViewMatrix;
+            double w = Math.Max(box.Width, 1e-9), h = Math.Max(box.Height, 1e-9);
+            double s = Math.Min(width / w, height / h);
+            foreach (var f in Entities)
+            {
+                if (!f.Visible || f.Deleted) continue;
+                var pts = f.GetDefinitionPoints().Select(p => toView.Transform(p))
+                    .Select(p => new PointF((float)((p.x - box.Left) * s), (float)(height - (p.y - box.Bottom) * s))).ToArray();
+                Color c = f.PenColor.IsForGround || f.PenColor.ByLayer || f.PenColor.ByBlock ? Color.Black : f.PenColor.SystemColor;
+                using (var pen = new Pen(c))
+                {
+                    if (pts.Length > 1) g.DrawLines(pen, pts);
+                    else if (pts.Length == 1) g.DrawRectangle(pen, pts[0].X, pts[0].Y, 1, 1);
+                }
+            }
+        }
+    }
+
+    public partial class vdPrimary
+    {
+        /// <summary>True when the object belongs to a document.</summary>
+        public bool IsDocumentRegister { get { return Document != null; } }
+    }
+
+    public partial class vdColor
+    {
+        /// <summary>An image the colour shows as a material (3-D faces).</summary>
+        public vdImageDef MaterialImage { get; set; }
+    }
+}
+
+namespace VectorDraw.Professional.vdPrimaries
+{
+    public partial class vdFigure
+    {
+        public enum VisibilityEnum { Visible = 0, Invisible = 1 }
+
+        public VisibilityEnum visibility
+        {
+            get { return Visible ? VisibilityEnum.Visible : VisibilityEnum.Invisible; }
+            set { Visible = value == VisibilityEnum.Visible; }
+        }
+
+        /// <summary>The class name of the figure, e.g. "vdAttribDef".</summary>
+        public string _TypeName { get { return GetType().Name; } }
+    }
+
+    [Serializable]
+    public class vdXProperty
+    {
+        public vdXProperty() { }
+        public vdXProperty(string name, object value) { Name = name; PropValue = value; }
+        public string Name { get; set; } = "";
+        public object PropValue { get; set; }
+    }
+
+    [Serializable]
+    public class vdXProperties : vdArray<vdXProperty>
+    {
+        public vdXProperty FindName(string name) { return this.FirstOrDefault(x => string.Equals(x.Name, name, StringComparison.OrdinalIgnoreCase)); }
+        /// <summary>Adds a property with this name, or returns the one already there.</summary>
+        public vdXProperty Add(string name)
+        {
+            var x = FindName(name);
+            if (x != null) return x;
+            x = new vdXProperty(name, null);
+            Add(x);
+            return x;
+        }
+    }
+
+    public partial class vdBlock
+    {
+        public vdXProperties XProperties { get; } = new vdXProperties();
+    }
+
+    public partial class vdImageDef
+    {
+        /// <summary>The image's size in pixels (0 without an image).</summary>
+        public double Width { get { return Image == null ? 0 : Image.Width; } }
+        public double Height { get { return Image == null ? 0 : Image.Height; } }
+    }
+}
+
+namespace VectorDraw.Professional.vdCollections
+{
+    public partial class vdEntities
+    {
+        public bool FindItem(vdFigure fig) { return fig != null && Contains(fig); }
+        public void InsertAt(int index, vdFigure fig) { Insert(Math.Max(0, Math.Min(index, Count)), fig); }
+    }
+
+    public partial class vdSelection
+    {
+        public bool AddItem(vdFigure fig, bool checkExisting) { return AddItem(fig, checkExisting, AddItemCheck.Nochecking); }
+    }
+
+    public partial class vdBlocks
+    {
+        public bool FindItem(vdBlock block) { return block != null && Contains(block); }
+
+        /// <summary>
+        /// A block holding copies of the document's model figures. An existing block of that name
+        /// is returned as it is when keepExisting, and otherwise filled again.
+        /// </summary>
+        public vdBlock AddFromDocument(string name, vdDocument doc, bool keepExisting)
+        {
+            if (doc == null) return null;
+            var b = FindName(name);
+            if (b != null && keepExisting) return b;
+            if (b == null) b = Add(name); else b.Entities.RemoveAll();
+            foreach (var f in doc.Model.Entities.ToList()) b.Entities.AddItem((vdFigure)f.Clone(Owner ?? doc));
+            return b;
+        }
+    }
+
+    public partial class vdImageDefs
+    {
+        /// <summary>An image definition for the file, added under the name (the one there when the name is taken).</summary>
+        public vdImageDef Add(string name, string fileName)
+        {
+            var d = FindName(name);
+            if (d != null) return d;
+            d = new vdImageDef(Owner) { Name = name, FileName = fileName };
+            if (File.Exists(fileName)) { try { d.Image = Image.FromFile(fileName); } catch (OutOfMemoryException) { } }
+            AddItem(d);
+            return d;
+        }
+    }
+}
+
+namespace VectorDraw.Professional.vdFigures
+{
+    public static class vdAttribListExtensions
+    {
+        /// <summary>The attribute with the tag (case ignored), or null.</summary>
+        public static vdAttrib FindTagName(this List<vdAttrib> list, string tag)
+        {
+            return list.FirstOrDefault(a => string.Equals(a.TagString, tag, StringComparison.OrdinalIgnoreCase));
+        }
+    }
+
+    public partial class vdInsert
+    {
+        /// <summary>One attribute per attribute definition of the block, with the definition's tag, value and place.</summary>
+        public void CreateDefaultAttributes()
+        {
+            Attributes.Clear();
+            if (Block == null) return;
+            foreach (var def in Block.Entities.OfType<vdAttribDef>())
+            {
+                var a = new vdAttrib { TagString = def.TagString, ValueString = def.ValueString, InsertionPoint = new gPoint(def.InsertionPoint), Height = def.Height };
+                a.SetUnRegisterDocument(Document);
+                Attributes.Add(a);
+            }
+        }
+
+        /// <summary>Sets the value of the attribute with the tag; false when there is none.</summary>
+        public bool SetAttribValue(string tag, string value)
+        {
+            var a = Attributes.FindTagName(tag);
+            if (a == null) return false;
+            a.ValueString = value;
+            return true;
+        }
+    }
+
+    public partial class vdText
+    {
+        public bool Bold { get; set; }
+    }
+
+    public partial class vdImage
+    {
+        /// <summary>The image's width in drawing units; the height follows the image's proportions.</summary>
+        public double ImageScale
+        {
+            get { return Width; }
+            set
+            {
+                Width = value;
+                if (ImageDefinition != null && ImageDefinition.Width > 0) Height = value * ImageDefinition.Height / ImageDefinition.Width;
+            }
+        }
+    }
+
+    public partial class vdDimension
+    {
+        public object Style { get; set; }
+        public gPoint DefPoint3 { get; set; } = new gPoint();
+        public gPoint DefPoint4 { get; set; } = new gPoint();
+    }
+
+    public partial class vdPolyhatch
+    {
+        public Vector ExtrusionVector { get; set; } = new Vector(0, 0, 1);
+    }
+
+    public partial class vd3DFace
+    {
+        public vd3DFace(vdDocument doc, gPoint p1, gPoint p2, gPoint p3, gPoint p4) : this(doc)
+        {
+            VertexList = new gPoints { new gPoint(p1), new gPoint(p2), new gPoint(p3), new gPoint(p4) };
+        }
+
+        /// <summary>Which edges are hidden, as a bit per edge (the same flag as InvisibilityFlag).</summary>
+        public int EdgeVisibility { get { return InvisibilityFlag; } set { InvisibilityFlag = value; } }
+    }
+
+    public partial class vdPolyface
+    {
+        /// <summary>Adds the face; with mergeVertexes, corners equal to vertexes already there reuse them.</summary>
+        public void Add3dFace(vd3DFace face, bool mergeVertexes)
+        {
+            if (!mergeVertexes) { Add3dFace(face); return; }
+            if (face == null) return;
+            var idx = new List<int>();
+            foreach (var p in face.VertexList)
+            {
+                int i = VertexList.FindIndex(v => v.Distance3D(p) < 1e-9);
+                if (i < 0) { VertexList.Add(new gPoint(p)); i = VertexList.Count - 1; }
+                idx.Add(i + 1);
+            }
+            while (idx.Count < 4) idx.Add(idx[idx.Count - 1]);
+            AddFaceItem(idx[0], idx[1], idx[2], idx[3], -1);
+        }
+
+        /// <summary>
+        /// Replaces the mesh with the section swept along the path. The section's basePoint is
+        /// carried along the path: for a circle the section turns with it (its x running outwards
+        /// from the centre, its y along +z), for other curves it is moved without turning. The
+        /// path is divided into segments steps; faces join consecutive copies of the section.
+        /// </summary>
+        public void Generate3dPathSection(vdCurve path, vdPolyline section, gPoint basePoint, int segments, double scale)
+        {
+            VertexList = new gPoints(); FaceList = new List<int>();
+            if (path == null || section == null) return;
+            var sec = section.VertexList.Select(v => new gPoint((v.x - basePoint.x) * (scale == 0 ? 1 : scale), (v.y - basePoint.y) * (scale == 0 ? 1 : scale), 0)).ToList();
+            if (sec.Count < 2) return;
+            var rings = new List<List<gPoint>>();
+            if (path is vdCircle c)
+            {
+                int n = Math.Max(3, segments);
+                for (int i = 0; i <= n; i++)
+                {
+                    double a = 2 * Math.PI * i / n;
+                    rings.Add(sec.Select(p => new gPoint(c.Center.x + (c.Radius + p.x) * Math.Cos(a), c.Center.y + (c.Radius + p.x) * Math.Sin(a), c.Center.z + p.y)).ToList());
+                }
+            }
+            else
+            {
+                foreach (var q in path.GetDefinitionPoints())
+                    rings.Add(sec.Select(p => new gPoint(q.x + p.x, q.y + p.y, q.z)).ToList());
+            }
+            int m = sec.Count;
+            foreach (var r in rings) foreach (var p in r) VertexList.Add(p);
+            for (int i = 0; i + 1 < rings.Count; i++)
+                for (int j = 0; j + 1 < m; j++)
+                {
+                    int a = i * m + j + 1, b = i * m + j + 2;
+                    AddFaceItem(a, b, b + m, a + m, -1);
+                }
+        }
+    }
+
+    public partial class vdPolyline
+    {
+        /// <summary>Reverses the direction: the vertexes in reverse order, each arc keeping its shape.</summary>
+        public void Reverse()
+        {
+            var v = VertexList.ToList();
+            int n = v.Count;
+            if (n < 2) return;
+            var r = new Vertexes();
+            for (int j = 0; j < n; j++)
+            {
+                var src = v[n - 1 - j];
+                double bulge = j < n - 1 ? -v[n - 2 - j].Bulge : (IsClosed ? -v[n - 1].Bulge : 0);
+                r.Add(new Vertex(src, bulge));
+            }
+            VertexList = r;
+        }
+
+        /// <summary>
+        /// Rounds every corner between two straight segments with an arc of the radius (closed
+        /// polylines at every vertex, open ones at the inner vertexes). A corner too tight for the
+        /// radius (its segments too short) is left sharp.
+        /// </summary>
+        public void FilletRadius(double radius = 0)
+        {
+            var v = VertexList.ToList();
+            if (radius <= 0 && v.Count > 1)
+            {
+                // No radius: a tenth of the shortest segment.
+                double shortest = double.MaxValue;
+                for (int i = 0; i + 1 < v.Count; i++) { double d = v[i].Distance2D(v[i + 1]); if (d > 1e-12) shortest = Math.Min(shortest, d); }
+                if (shortest < double.MaxValue) radius = shortest / 10;
+            }
+            int n = v.Count;
+            if (n < 3 || radius <= 0) return;
+            var r = new Vertexes();
+            for (int i = 0; i < n; i++)
+            {
+                bool inner = IsClosed || (i > 0 && i < n - 1);
+                Vertex prev = v[(i - 1 + n) % n], cur = v[i], next = v[(i + 1) % n];
+                if (!inner || prev.Bulge != 0 || cur.Bulge != 0)
+                {
+                    r.Add(new Vertex(cur, cur.Bulge));
+                    continue;
+                }
+                double ax = prev.x - cur.x, ay = prev.y - cur.y, bx = next.x - cur.x, by = next.y - cur.y;
+                double la = Math.Sqrt(ax * ax + ay * ay), lb = Math.Sqrt(bx * bx + by * by);
+                if (la < 1e-12 || lb < 1e-12) { r.Add(new Vertex(cur, 0)); continue; }
+                double cosT = Math.Max(-1, Math.Min(1, (ax * bx + ay * by) / (la * lb)));
+                double theta = Math.Acos(cosT);
+                if (theta < 1e-9 || Math.PI - theta < 1e-9) { r.Add(new Vertex(cur, 0)); continue; }
+                double t = radius / Math.Tan(theta / 2);
+                if (t > la / 2 + 1e-12 || t > lb / 2 + 1e-12) { r.Add(new Vertex(cur, 0)); continue; }
+                var p1 = new gPoint(cur.x + ax / la * t, cur.y + ay / la * t, cur.z);
+                var p2 = new gPoint(cur.x + bx / lb * t, cur.y + by / lb * t, cur.z);
+                double turn = (-ax) * by - (-ay) * bx; // cross of incoming direction and outgoing
+                double bulge = Math.Tan((Math.PI - theta) / 4) * (turn > 0 ? 1 : -1);
+                r.Add(new Vertex(p1, bulge));
+                r.Add(new Vertex(p2, 0));
+            }
+            VertexList = r;
         }
     }
 }

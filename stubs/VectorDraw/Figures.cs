@@ -83,7 +83,7 @@ namespace VectorDraw.Professional.vdFigures
     }
 
     [Serializable]
-    public class vdPolyline : vdCurve
+    public partial class vdPolyline : vdCurve
     {
         /// <summary>The region operations of Combine.</summary>
         public enum CombineMode
@@ -391,7 +391,7 @@ namespace VectorDraw.Professional.vdFigures
     }
 
     [Serializable]
-    public class vdText : vdFigure
+    public partial class vdText : vdFigure
     {
         public vdText() { }
         public vdText(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
@@ -460,7 +460,7 @@ namespace VectorDraw.Professional.vdFigures
 
     /// <summary>A face of three or four corners (a triangle repeats its third corner).</summary>
     [Serializable]
-    public class vd3DFace : vdFigure
+    public partial class vd3DFace : vdFigure
     {
         public vd3DFace() { VertexList = new gPoints { new gPoint(), new gPoint(), new gPoint(), new gPoint() }; }
         public vd3DFace(vdDocument doc) : this() { SetUnRegisterDocument(doc); setDocumentDefaults(); }
@@ -477,7 +477,7 @@ namespace VectorDraw.Professional.vdFigures
     /// indexes, a negative or zero fourth index repeating the third, then a colour index).
     /// </summary>
     [Serializable]
-    public class vdPolyface : vdFigure
+    public partial class vdPolyface : vdFigure
     {
         public vdPolyface() { }
         public vdPolyface(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
@@ -570,7 +570,7 @@ namespace VectorDraw.Professional.vdFigures
 
     /// <summary>An instance of a block at InsertionPoint, scaled and rotated.</summary>
     [Serializable]
-    public class vdInsert : vdFigure
+    public partial class vdInsert : vdFigure
     {
         public vdInsert() { }
         public vdInsert(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
@@ -640,19 +640,19 @@ namespace VectorDraw.Professional.vdFigures
 
     /// <summary>A filled region bounded by curves.</summary>
     [Serializable]
-    public class vdPolyhatch : vdFigure
+    public partial class vdPolyhatch : vdFigure
     {
         public vdPolyhatch() { }
         public vdPolyhatch(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
         public vdHatchProperties HatchProperties { get; set; } = new vdHatchProperties();
-        public List<vdCurves> PolyCurves { get; } = new List<vdCurves>();
+        public vdArray<vdCurves> PolyCurves { get; } = new vdArray<vdCurves>();
         public override gPoints GetDefinitionPoints() { return new gPoints(PolyCurves.SelectMany(c => c.Cast<vdFigure>()).SelectMany(f => f.GetDefinitionPoints())); }
         public override void Transformby(Matrix m) { foreach (var c in PolyCurves) foreach (vdFigure f in c) f.Transformby(m); }
     }
 
     /// <summary>A dimension between two points, with its text.</summary>
     [Serializable]
-    public class vdDimension : vdFigure
+    public partial class vdDimension : vdFigure
     {
         public vdDimension() { }
         public vdDimension(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
@@ -673,7 +673,7 @@ namespace VectorDraw.Professional.vdFigures
 
     /// <summary>A raster image placed at InsertionPoint.</summary>
     [Serializable]
-    public class vdImage : vdFigure
+    public partial class vdImage : vdFigure
     {
         public vdImage() { }
         public vdImage(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
@@ -722,7 +722,7 @@ namespace VectorDraw.Professional.vdPrimaries
 {
     /// <summary>The image file behind vdImage figures.</summary>
     [Serializable]
-    public class vdImageDef : vdPrimary
+    public partial class vdImageDef : vdPrimary
     {
         public vdImageDef() { }
         public vdImageDef(vdDocument doc) { SetUnRegisterDocument(doc); }

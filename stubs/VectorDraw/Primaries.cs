@@ -14,7 +14,7 @@ namespace VectorDraw.Professional.vdObjects
 {
     /// <summary>A pen or fill colour: a system colour, or "foreground", or by layer/block.</summary>
     [Serializable]
-    public class vdColor
+    public partial class vdColor
     {
         private Color _color = Color.White;
         public vdColor() { }
@@ -59,7 +59,7 @@ namespace VectorDraw.Professional.vdObjects
 {
     /// <summary>Anything that lives in a document.</summary>
     [Serializable]
-    public class vdPrimary
+    public partial class vdPrimary
     {
         private vdDocument _document;
         private static long _nextHandle = 1;
@@ -97,7 +97,7 @@ namespace VectorDraw.Professional.vdPrimaries
 {
     /// <summary>A drawable entity with pen properties, a layer and a bounding box.</summary>
     [Serializable]
-    public class vdFigure : vdPrimary
+    public partial class vdFigure : vdPrimary
     {
         private vdColor _penColor = new vdColor { IsForGround = true };
         public vdColor PenColor { get { return _penColor; } set { _penColor = value ?? new vdColor(); } }
@@ -174,7 +174,7 @@ namespace VectorDraw.Professional.vdPrimaries
 
     /// <summary>A named group of entities inserted by vdInsert.</summary>
     [Serializable]
-    public class vdBlock : vdPrimary
+    public partial class vdBlock : vdPrimary
     {
         public vdBlock() { }
         public vdBlock(vdDocument doc) { SetUnRegisterDocument(doc); }

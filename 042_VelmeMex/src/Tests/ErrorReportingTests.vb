@@ -1,7 +1,7 @@
 Imports Microsoft.VisualStudio.TestTools.UnitTesting
 Imports VelmeMex.ErrorReporting
 
-Namespace Tests
+Namespace ErrorReporting.Tests
 
 ''' <summary>
 ''' The program these tests run under: only what the error reports read (name, folders, language).

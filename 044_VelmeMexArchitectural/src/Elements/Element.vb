@@ -94,6 +94,67 @@ Public MustInherit Class Element
         End Get
     End Property
 
+    Protected _Locked As New TBoolean(False, True, "", "", "Cat_General", SchemaInfo.PropType.BooleanCombo, "YesNo", "")
+
+    ''' <summary>
+    ''' A locked element is not picked by clicks or selection windows.
+    ''' </summary>
+    <Localization.Attributes.LocalizedNames("Locked", "Κλειδωμένο")>
+    Public Property Locked As Boolean
+        Get
+            Return _Locked.Value
+        End Get
+        Set(value As Boolean)
+            _Locked.Value = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' False for elements that can't be cut, copied and pasted.
+    ''' </summary>
+    Public Overridable ReadOnly Property Copiable As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True when a change of the element's properties needs a new sketch; modified elements
+    ''' that return False keep their figures.
+    ''' </summary>
+    Public Overridable ReadOnly Property ResketchAfterPropertyChange As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The key by which copied elements are numbered together: elements of one type share it.
+    ''' </summary>
+    Public Overridable ReadOnly Property TypeDifferentiator As String
+        Get
+            Return Me.GetType.FullName
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The name of the element's type, as shown in lists.
+    ''' </summary>
+    Public Overridable ReadOnly Property TypeName As String
+        Get
+            Return Me.GetType.Name
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The floor the element is stored on.
+    ''' </summary>
+    Public ReadOnly Property OwnerFloor As Floor
+        Get
+            Return Floor
+        End Get
+    End Property
+
     Public Overridable ReadOnly Property Domain As Domains
         Get
             Return Domains.Architectural
@@ -260,7 +321,7 @@ Public MustInherit Class Element
     ''' Moves the element by the vector from the line's start to its end.
     ''' </summary>
     Public Overridable Sub Displace(DisplacementVector As Line)
-        _BoundingBox.Displace(DisplacementVector)
+        _BoundingBox.Displace(DisplacementVector.FromPoint, DisplacementVector.ToPoint)
     End Sub
 
     Public Overridable Sub SetFloor(newFloor As Floor)

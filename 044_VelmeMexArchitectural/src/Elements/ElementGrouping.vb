@@ -10,6 +10,10 @@ Public Class ElementGrouping
     ''' True for the elements that belong to the group.
     ''' </summary>
     Public ReadOnly Property Selector As Func(Of Element, Boolean)
+    ''' <summary>
+    ''' The element types the group was made of; empty for a group made with a selector.
+    ''' </summary>
+    Public ReadOnly Property ElementTypesInGroup As New List(Of Type)
 
     Public Sub New(key As String, name As String, selector As Func(Of Element, Boolean))
         Me.Key = key
@@ -22,6 +26,7 @@ Public Class ElementGrouping
     ''' </summary>
     Public Sub New(key As String, name As String, types As IEnumerable(Of Type))
         Me.New(key, name, Function(e As Element) e IsNot Nothing AndAlso types.Any(Function(t) t.IsInstanceOfType(e)))
+        ElementTypesInGroup.AddRange(types)
     End Sub
 
     Public Overrides Function ToString() As String

@@ -175,6 +175,26 @@ Public Class Constants
   End Enum
 
   ''' <summary>
+  ''' Horizontal text justification, numbered as the engine's VdConstHorJust, so a value can be
+  ''' passed where the engine's justification is asked for.
+  ''' </summary>
+  Public Enum HorJustify
+    Left = 0
+    Middle = 1
+    Right = 2
+  End Enum
+
+  ''' <summary>
+  ''' Vertical text justification, numbered as the engine's VdConstVerJust.
+  ''' </summary>
+  Public Enum VerJustify
+    Baseline = 0
+    Bottom = 1
+    Middle = 2
+    Top = 3
+  End Enum
+
+  ''' <summary>
   ''' DWG and DXF members share one numbering; a value repeated across the groups would make two
   ''' versions indistinguishable.
   ''' </summary>

@@ -148,14 +148,14 @@ Public Class Document
   ''' <summary>
   ''' Adds the image to the document's images and an image figure that fills the box.
   ''' </summary>
-  Public Function AddImage(Image As Image, Box As Box) As vdImage
+  Public Function AddImage(Image As Image, Box As VelmeMex.Geometry.Box) As vdImage
     Dim def As New vdImageDef(_vdDoc)
     def.Name = "Image" & def.Handle.ToString()
     def.Image = Image
     _vdDoc.Images.AddItem(def)
     Dim img As New vdImage(_vdDoc)
     img.ImageDefinition = def
-    img.InsertionPoint = New gPoint(Box.Min)
+    img.InsertionPoint = Box.BottomLeft.TogPoint()
     img.Width = Box.Width
     img.Height = Box.Height
     Entities.AddItem(img)

@@ -145,7 +145,7 @@ Namespace Drawings
                 Dim boxes = (From kid In kids
                              Let box = Box.FromTopLeftWidthHeight(tl.PolarRight(Me.BoxW + 2 * Dx1), BoxW, BoxH)
                              Select box).ToList
-                Box.Tile(boxes, gap:=Dx1)
+                Box.Tile(boxes, dx_bet:=Dx1)
 
                 For k = 0 To kids.Count - 1
                     Dim kid = kids(k)

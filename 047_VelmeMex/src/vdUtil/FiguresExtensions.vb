@@ -20,7 +20,7 @@ Namespace vdUtil
             For Each fig In figures
                 sel.AddItem(fig)
             Next
-            Return New Box(sel.GetBoundingBox())
+            Return New Geometry.Box(sel.GetBoundingBox())
         End Function
 
 
@@ -90,7 +90,7 @@ Namespace vdUtil
         ''' </summary>
         <Extension>
         Public Function WithExtraZ(polyline As vdPolyline, extraZ As Double) As vdPolyline
-            For Each v As Vertex In polyline.VertexList
+            For Each v As VectorDraw.Geometry.Vertex In polyline.VertexList
                 v.z += extraZ
             Next
             Return polyline
@@ -102,7 +102,7 @@ Namespace vdUtil
         ''' </summary>
         <Extension>
         Public Function WithZ(polyline As vdPolyline, z As Double) As vdPolyline
-            For Each v As Vertex In polyline.VertexList
+            For Each v As VectorDraw.Geometry.Vertex In polyline.VertexList
                 v.z = z
             Next
             Return polyline

@@ -24,7 +24,7 @@ namespace VelmeMex.Documents
         {
             string outFdr;
 
-            _WaitForm = new WaitForm(_Strings.get_LocalizedString("%%Message_GatheringData%%"), _Strings.get_LocalizedString("%%Message_PleaseWait%%"), WaitForm.WaitImages._32x32, 0);
+            _WaitForm = new WaitForm(_Strings["%%Message_GatheringData%%"], _Strings["%%Message_PleaseWait%%"], WaitForm.WaitImages.Wait, 0);
             _WaitForm.Show();
             PDFConverter converter;
             converter = new PDFConverter(License.Instance.WatermarkText1, PDFConverter.Modes.Default, PdfAType.None);
@@ -55,7 +55,7 @@ namespace VelmeMex.Documents
                 }
                 catch (Exception)
                 {
-                    FileSystem.OpenFolderFocusFile(outFdr);
+                    FileSystem.FileSystem.OpenFolderFocusFile(outFdr);
                 }
             }
             _WaitForm.Close();
@@ -65,7 +65,7 @@ namespace VelmeMex.Documents
         {
             string outFdr;
 
-            _WaitForm = new WaitForm(_Strings.get_LocalizedString("%%Message_GatheringData%%"), _Strings.get_LocalizedString("%%Message_PleaseWait%%"), WaitForm.WaitImages._32x32, 0);
+            _WaitForm = new WaitForm(_Strings["%%Message_GatheringData%%"], _Strings["%%Message_PleaseWait%%"], WaitForm.WaitImages.Wait, 0);
             _WaitForm.Show();
             PDFConverter converter;
             converter = new PDFConverter(License.Instance.WatermarkText1, PDFConverter.Modes.Default, PdfAType.None);
@@ -102,7 +102,7 @@ namespace VelmeMex.Documents
             }
             catch (Exception)
             {
-                FileSystem.OpenFolderFocusFile(outFdr);
+                FileSystem.FileSystem.OpenFolderFocusFile(outFdr);
             }
         }
 
@@ -112,13 +112,13 @@ namespace VelmeMex.Documents
         /// </summary>
         private void UpdateWaitingForm(object sender, Section Section, int StartPage, double Completed)
         {
-            _WaitForm.UpdateMessage("", _Strings.get_LocalizedString("%%Message_WritingReport%%") + Environment.NewLine + Section.Title,
+            _WaitForm.UpdateMessage("", _Strings["%%Message_WritingReport%%"] + Environment.NewLine + Section.Title,
                                     Convert.ToInt32(Math.Round(Completed)), -1);
         }
 
         private void UpdateWaitingFromImg(object sender, string image, string owner)
         {
-            _WaitForm.UpdateMessage("", _Strings.get_LocalizedString("%%Message_WritingReport%%") + Environment.NewLine + owner + ": " + image,
+            _WaitForm.UpdateMessage("", _Strings["%%Message_WritingReport%%"] + Environment.NewLine + owner + ": " + image,
                                     -1, -1);
         }
     }
