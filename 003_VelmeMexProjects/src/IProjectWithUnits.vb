@@ -6,5 +6,5 @@ Public Interface IProjectWithUnits
   ''' <summary>
   ''' Lets callers read or replace the unit list of any project that carries one.
   ''' </summary>
-  Property Units() As Units.Units
+  Property Units() As VelmeMex.Units
 End Interface

@@ -317,7 +317,7 @@ Public MustInherit Class Project
     Public Shared Sub OpenProject(projectFileName As String, project As Project, ByRef ret As OpenProjectResult)
         ' Reset on every open; OpenProjectTemplate sets it back to True afterwards.
         project._NotSavedToFile = False
-        If Not File.Exists(projectFileName) Then
+        If Not System.IO.File.Exists(projectFileName) Then
             ret = OpenProjectResult.FileNotFound
             Exit Sub
         End If
@@ -416,6 +416,17 @@ Public MustInherit Class Project
         LaterSchemaVersion
         ProjectFeaturesNotSupportedByLicense
         Undefined
+        ''' <summary>Opened: the same result as OK.</summary>
+        Succeeded = OK
+        Loaded = OK
+        Success = OK
+        ''' <summary>The opening was stopped before the file was read.</summary>
+        Abort = Undefined + 1
+        ''' <summary>Another running instance holds the file.</summary>
+        OtherInstanceLocked
+        ''' <summary>No file path was given or it cannot be resolved.</summary>
+        UnknownFilePath
+        UserCanceled
     End Enum
 
     Public Enum SaveProjectResult
@@ -425,6 +436,12 @@ Public MustInherit Class Project
         SaveAsCancelled
         NoFilenameSpecified
         EvaluationEditionCannotSave
+        ''' <summary>Saved: the same result as OK.</summary>
+        Success = OK
+        Done = OK
+        Cancelled = SaveAsCancelled
+        ''' <summary>The licence in use does not allow saving over this project.</summary>
+        CannotOverWorkLicense
     End Enum
 
     ''' <summary>
@@ -461,7 +478,7 @@ Public MustInherit Class Project
         _RevisionDate.Value = Date.Now
         Save = SaveProjectResult.UnknownError
         Unlock()    ' Now save to "path" overwriting the same project file if exists
-        If File.Exists(sFilename) Then
+        If System.IO.File.Exists(sFilename) Then
             'If the project already existed, replace it but makes backup
             Dim errors As String = ""
             ' No time prefix here, so each save replaces the previous backup of a file with the
@@ -546,14 +563,14 @@ Public MustInherit Class Project
         Else
             ' Add subitems found as fields
             Dim t As Type = Node.Tag.GetType
-            Dim fields() As Reflection.FieldInfo = t.GetFields(Reflection.BindingFlags.IgnoreCase Or
-                                                               Reflection.BindingFlags.Instance Or
-                                                               Reflection.BindingFlags.Public Or
-                                                               Reflection.BindingFlags.NonPublic Or
-                                                               Reflection.BindingFlags.FlattenHierarchy)
+            Dim fields() As System.Reflection.FieldInfo = t.GetFields(System.Reflection.BindingFlags.IgnoreCase Or
+                                                               System.Reflection.BindingFlags.Instance Or
+                                                               System.Reflection.BindingFlags.Public Or
+                                                               System.Reflection.BindingFlags.NonPublic Or
+                                                               System.Reflection.BindingFlags.FlattenHierarchy)
 
             visited.Add(Node.Tag)
-            For Each f As Reflection.FieldInfo In fields
+            For Each f As System.Reflection.FieldInfo In fields
                 ' Leading underscores are dropped for display, e.g. "_Code" shows as "Code".
                 Dim FieldName As String = f.Name.TrimStart("_"c)
                 Dim v = f.GetValue(Node.Tag)
@@ -617,8 +634,8 @@ Public MustInherit Class Project
             If AddDate Then bckFilename = $"{Now.ToString("yyyy-MM-dd_HH-mm-ss")}___" & bckFilename
             '
             Dim dest = Application.Current.Folders.GetAppDataFolder($"Backup\{bckFilename}")
-            File.Copy(projectFile, dest, True)
-            If MakeHidden Then File.SetAttributes(dest, FileAttributes.Hidden)
+            System.IO.File.Copy(projectFile, dest, True)
+            If MakeHidden Then System.IO.File.SetAttributes(dest, FileAttributes.Hidden)
         Catch ex As Exception
             BackUpProjectFile = False
             If errors <> "" Then errors &= vbCrLf

@@ -107,7 +107,7 @@ Public Class RecentList
   End Sub
 
   Public Sub Save()
-    XMLSerializer.SerializeToXml(RecentList.Filename, Me)
+    Serialization.XMLSerializer.SerializeToXml(RecentList.Filename, Me)
   End Sub
 
   Public Shared Function Load() As RecentList

@@ -31,9 +31,25 @@ Public Class SchemaInfo
         ''' </summary>
         Setup = NumericUpDown
         ''' <summary>
+        ''' A real number, edited as a number.
+        ''' </summary>
+        [Double] = NumericUpDown
+        ''' <summary>
+        ''' A yes/no value, edited in a combo box.
+        ''' </summary>
+        [Boolean] = BooleanCombo
+        ''' <summary>
         ''' No editor of its own, as Undefined.
         ''' </summary>
         None = Undefined
+        ''' <summary>
+        ''' A value picked from a named list of values, edited in a combo box.
+        ''' </summary>
+        Enumeration = Combobox
+        ''' <summary>
+        ''' A yes/no choice, edited in a combo box.
+        ''' </summary>
+        YesNo = BooleanCombo
     End Enum
 
     Private Shared SchemaInfos As New List(Of SchemaInfo)

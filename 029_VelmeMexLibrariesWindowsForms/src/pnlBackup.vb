@@ -32,7 +32,7 @@ Public Class pnlBackup
         numDays.SetBounds(240, 46, 80, 20)
         numDays.Minimum = 1
         numDays.Maximum = 365
-        numDays.Value = Math.Max(1, Math.Min(365, s.RemindBackupDaysInterval))
+        numDays.Value = System.Math.Max(1, System.Math.Min(365, s.RemindBackupDaysInterval))
         numDays.Enabled = s.RemindBackup
 
         lblLastBackup.SetBounds(16, 84, 500, 20)

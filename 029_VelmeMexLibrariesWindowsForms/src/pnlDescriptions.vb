@@ -110,8 +110,8 @@ Public Class pnlDescriptions
 
                 '-Edit
                 rbGroupElectricians = New RibbonGroup("EditDescriptions", "Τροποποίηση")
-                rbGroupElectricians.AddTool("AddDescription", Strings("Add"), "", Tool.ToolType.ButtonTool, "Common\list_add32x32.png", "Common\list_add32x32.png", Tool.ToolSize.Large, True)
-                rbGroupElectricians.AddTool("DeleteDescription", Strings("Delete"), "", Tool.ToolType.ButtonTool, "Common\list_delete32x32.png", "Common\list_delete32x32.png", Tool.ToolSize.Large, True)
+                rbGroupElectricians.AddTool("AddDescription", Strings("Add"), "", Tool.ToolType.Button, "Common\list_add32x32.png", "Common\list_add32x32.png", Tool.ToolSize.Large, True)
+                rbGroupElectricians.AddTool("DeleteDescription", Strings("Delete"), "", Tool.ToolType.Button, "Common\list_delete32x32.png", "Common\list_delete32x32.png", Tool.ToolSize.Large, True)
                 rbTab.Groups.Add(rbGroupElectricians)
                 _Toolset.Ribbon.AddTabs(rbTab)
             End If

@@ -1222,6 +1222,8 @@ Public Class Units
 					baseValue = nValue * 1.163
 				Case Power.Watt
 					baseValue = nValue
+				Case Power.kWPerM2
+					baseValue = nValue * 1000
 			End Select
 			Select Case ToUnit
 				Case Power.BTU_per_hour
@@ -1230,6 +1232,8 @@ Public Class Units
 					result = baseValue / 1.163
 				Case Power.Watt
 					result = baseValue
+				Case Power.kWPerM2
+					result = baseValue / 1000
 			End Select
 			Return result
 		End Function
@@ -1934,6 +1938,8 @@ Public Class Units
 		Watt = 101
 		kcal_per_hour = 102
 		BTU_per_hour = 103
+		''' <summary>kW per m² of surface: the unit the weather files keep solar heat gain factors in; converting it to another power unit gives that unit per m².</summary>
+		kWPerM2 = 104
 	End Enum
 	Public Enum SoundPowerLevel
 		dbA = 9001

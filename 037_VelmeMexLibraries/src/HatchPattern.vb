@@ -232,7 +232,7 @@ Public Class HatchPattern
             Dim tp As New VectorDraw.Geometry.gPoint(r.Width * 1.1, r.Height - 0.25 * r.Height)
             Dim rad As Double = DToR(270)
             For Each txt As String In text
-                vdUtil.Documents.AddTextToDocument(TempDoc, txt, tp, 0.15 * r.Height, 0, Drawings.Constants.PenColors.TiBlack, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerTop, "")
+                vdUtil.Documents.AddTextToDocument(TempDoc, txt, tp, 0.15 * r.Height, 0, Drawings.Constants.PenColors.Black, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerTop, "")
                 tp = tp.Polar(rad, 0.3 * r.Width)
             Next
         End If
@@ -300,8 +300,8 @@ Public Class HatchPattern
     ''' </summary>
     Public Shared Function FromFile(hatchname As String) As HatchPattern
         Dim ds As New VelmeMex.Serialization.XMLDeserializer
-        Dim file As String = IO.Path.Combine(Applications.Application.Current.Folders.StartupPath, "libraries\hatches\" & hatchname & ".hatch")
-        Return ds.DeserializeFromXml(Of HatchPattern)(file, "")
+        Dim file As String = IO.Path.Combine(Applications.Application.Current.Folders.StartupPath, "libraries", "hatches", hatchname & ".hatch")
+        Return DirectCast(ds.DeserializeFromXml(file, ""), HatchPattern)
     End Function
     ''' <summary>
     ''' The pattern read from the file is copied into a new instance, and then only the name is

@@ -22,7 +22,7 @@ Public Class Hatches
     Public Sub New()
         MyBase.New(LibraryType.Standard)
         Filename = IO.Path.Combine(LibraryFolder(Type), "hatches.lib")
-        Open()
+        Open(Me)
         ' Sorting happens only here, after Open; patterns added to the list later stay where they
         ' were added.
         _Hatches.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)

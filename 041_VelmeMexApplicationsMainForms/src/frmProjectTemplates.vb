@@ -178,7 +178,7 @@ Public Class frmProjectTemplates
             End If
             ' The file name comes from the filtered name, so it has no characters that are invalid
             ' in a file name.
-            Dim templateFullFileName = $"{appDataTemplatesFolder}\{templateName}{CType(Application.Current, FormsApplication).FileExtension}"
+            Dim templateFullFileName = Path.Combine(appDataTemplatesFolder, $"{templateName}{CType(Application.Current, FormsApplication).FileExtension}")
             result = _project.SaveAsTemplate(templateName, description, templateFullFileName)
         End If
 

@@ -26,7 +26,7 @@ Public MustInherit Class pnlStartPage
     Implements IHasHelp
     Implements IReceivesActions
     Implements IRaisesGenericEvent
-    Implements ILocalizable
+    Implements VelmeMex.WindowsForms.ILocalizable
     Implements IHasToolSet
 
     Public Event GenericEvent(sender As Object, cmd As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
@@ -777,7 +777,7 @@ Public MustInherit Class pnlStartPage
     End Function
 
     'In case the forms language changes or the language interface button is pressed to localize the forms
-    Public Sub Localize(Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
         _Controls.Localize(Language)
     End Sub
     ''' <summary>
@@ -801,7 +801,7 @@ Public MustInherit Class pnlStartPage
         End If
     End Sub
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Name)
         End Get

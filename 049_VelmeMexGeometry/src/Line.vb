@@ -142,41 +142,41 @@ Public Class Line
     ''' constructor must too.
     ''' </summary>
     Sub New()
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
     End Sub
 
     Sub New(x1#, y1#, x2#, y2#)
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
         FromPoint = New Point(x1, y1)
         ToPoint = New Point(x2, y2)
     End Sub
     Sub New(points As List(Of Point))
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
         ' The given point objects are stored without copying, so changing them later moves this
         ' line. Items after index 1 are ignored, and fewer than two items throw.
         _FromPoint = points(0)
         _ToPoint = points(1)
     End Sub
     Sub New(ParamArray points() As Point)
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
         ' Like the list overload, this stores the passed points themselves.
         _FromPoint = points(0)
         _ToPoint = points(1)
     End Sub
 
     Sub New(e As Line)
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
         ' The new line gets new point objects, so it shares none with e.
         _FromPoint = New Point(e.FromPoint)
         _ToPoint = New Point(e.ToPoint)
     End Sub
     Sub New(l As GeoLine)
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
         _FromPoint = New Point(l.StartPoint)
         _ToPoint = New Point(l.EndPoint)
     End Sub
     Sub New(v As GeoLine, Unit%)
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
         _FromPoint = New Point(v.StartPoint, Unit)
         _ToPoint = New Point(v.EndPoint, Unit)
     End Sub
@@ -751,7 +751,7 @@ Public Class Line
     End Property
 
     Public Sub New(fromPoint As Point, toPoint As Point, Optional sTag As String = "")
-        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.NumericUpDown, False, "")
+        _LengthSchema = SchemaInfo.GetSchemaInfo(0, "", "N3", 0D, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Double, False, "")
         _FromPoint = New Point(fromPoint)
         _ToPoint = New Point(toPoint)
         _Tag = sTag

@@ -11,7 +11,7 @@ Partial Public Class Polyline
 
     Public Property guid As System.Guid = System.Guid.NewGuid() Implements ISerializable.guid
     Protected _Vertexes As New VelmeMex.DataTypes.TList(Of Vertex)
-    Private _IsClosed As New VelmeMex.DataTypes.TBoolean(False, True, "", "", "", VelmeMex.DataTypes.SchemaInfo.PropType.BooleanCombo, "YesNo", "")
+    Private _IsClosed As New VelmeMex.DataTypes.TBoolean(False, True, "", "", "", VelmeMex.DataTypes.SchemaInfo.PropType.Boolean, "YesNo", "")
     Public ReadOnly Property Vertexes As IList(Of Geometry.Vertex)
         Get
             Return _Vertexes

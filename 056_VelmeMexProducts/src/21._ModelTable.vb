@@ -561,8 +561,8 @@ Public MustInherit Class ModelTable
 
     <SchemaInfo("ImageB64")>
     <TypeConverter(GetType(UI.PropertyGridBitmapConverter))>
-    Public Overridable Property ImageBitmap As Image
-        Set(value As Image)
+    Public Overridable Property ImageBitmap As Drawing.Image
+        Set(value As Drawing.Image)
             _ImageB64.Value = Imaging.Utils.ImageToBase64(value)
         End Set
         Get
@@ -588,8 +588,8 @@ Public MustInherit Class ModelTable
 
     <SchemaInfo("DimensionDrawingB64")>
     <TypeConverter(GetType(UI.PropertyGridBitmapConverter))>
-    Public Property DimensionDrawingBitmap As Image
-        Set(value As Image)
+    Public Property DimensionDrawingBitmap As Drawing.Image
+        Set(value As Drawing.Image)
             _DimensionDrawingB64.Value = Imaging.Utils.ImageToBase64(value)
         End Set
         Get

@@ -240,6 +240,11 @@ Namespace Pricing
 ''' Defines an interface for a catalogue containing pricing information about products.
 ''' </summary>
 Public Interface IProductPricingCatalogue
+    ReadOnly Property Suppliers As ExtendedList(Of Supplier)
+    ReadOnly Property DefaultCategorySuppliers As ExtendedList(Of DefaultCategorySupplier)
+    ReadOnly Property SupplierItems As ExtendedList(Of SupplierItem)
+    ReadOnly Property Items As ExtendedList(Of Item)
+
     ''' <summary>
     ''' The supplier is chosen per category, unlike GetGenericSupplier, which takes no argument.
     ''' </summary>
@@ -256,7 +261,7 @@ Public Interface IProductPricingCatalogue
     ''' <summary>
     ''' Each Exists overload is chosen at compile time from the static type of its argument.
     ''' </summary>
-    Function Exists(ByVal SupplierItem As Supplier.SupplierItem) As Boolean
+    Function Exists(ByVal SupplierItem As SupplierItem) As Boolean
 
     Function Exists(ByVal Supplier As Supplier) As Boolean
 
@@ -265,13 +270,13 @@ Public Interface IProductPricingCatalogue
     ''' <summary>
     ''' Returns the items of a particular model.
     ''' </summary>
-    Function GetSupplierItems(modelGuid As String) As ExtendedList(Of VelmeMex.Products.Pricing.Supplier.SupplierItem)
+    Function GetSupplierItems(modelGuid As String) As ExtendedList(Of VelmeMex.Products.Pricing.SupplierItem)
 
     ''' <summary>
     ''' The lookup needs both the model guid and the supplier guid, since one model can have items
     ''' from several suppliers.
     ''' </summary>
-    Function GetSupplierItem(modelGuid As String, supplierGuid As String) As VelmeMex.Products.Pricing.Supplier.SupplierItem
+    Function GetSupplierItem(modelGuid As String, supplierGuid As String) As VelmeMex.Products.Pricing.SupplierItem
     Function GetItem(modelGuid As String) As VelmeMex.Products.Pricing.Item
 End Interface
 

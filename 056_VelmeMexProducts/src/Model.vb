@@ -18,7 +18,7 @@ Public MustInherit Class Model
     Protected _guid As Guid = Guid.NewGuid
     Protected _Table As New VelmeMex.DataTypes.ObjectReference
 
-    Public Property guid As Guid
+    Public Property guid As Guid Implements DataTypes.ISerializable.guid
         Get
             Return _guid
         End Get
@@ -123,7 +123,7 @@ Public MustInherit Class Model
 
     Public Overridable Sub Initialize() Implements INeedsInitialization.Initialize
     End Sub
-    Public Overridable Sub InitializeDefaults() Implements INeedsInitialization.InitializeDefaults
+    Public Overridable Sub InitializeDefaults()
     End Sub
 
     ''' <summary>

@@ -138,7 +138,7 @@ Public Class ProductsLibrary
         Me.UpdateViewUnits()
     End Sub
 
-    Public Sub UpdateViewUnits()
+    Public Sub UpdateViewUnits() Implements ILibraryWithUnits.UpdateViewUnits
         Me.Units.UpdateObjectViewUnits(Me)
     End Sub
 
@@ -438,12 +438,12 @@ Public Class ProductsLibrary
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides ReadOnly Property CurrentSchemaVersion() As Version
+    Public Overrides ReadOnly Property CurrentSchemaVersion() As System.Version
         Get
             ' Every category currently uses schema 1.0.0.0.
             Select Case Me.Category
                 Case Else
-                    Return New Version(1, 0, 0, 0)
+                    Return New System.Version(1, 0, 0, 0)
             End Select
         End Get
     End Property

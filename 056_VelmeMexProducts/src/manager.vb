@@ -329,7 +329,7 @@ Public MustInherit Class Manager
             ' empty string, which is passed to the client as entered.
             Dim username = InputBox("Input ftp server username:", "FTP server credentials")
             Dim password = InputBox("Input ftp server password:", "FTP server credentials")
-            FtpClient = New FtpClient("ftp://203.0.113.10", username, password, "www")
+            FtpClient = New FtpClient(My.Settings.ProductsLibraryFtpServer, username, password, "www")
         End Sub
 
         Private FtpClient As FtpClient

@@ -10,9 +10,9 @@ using VelmeMex.Applications.MainForms;
 using VelmeMex.Libraries.WindowsForms;
 using VelmeMex.Projects;
 using VelmeMex.Serialization;
-using VelmeMex.Utilities;
 using VelmeMex.WindowsForms;
 using VelmeMex.WindowsForms.XControls;
+using ComboBox = System.Windows.Forms.ComboBox;
 
 namespace VelmeMex.Tests
 {

@@ -4,7 +4,6 @@ using System.Xml.Serialization;
 using System.IO;
 using System.Diagnostics;
 using VelmeMex.Serialization;
-using VelmeMex.TSystem.CastleRock;
 using VelmeMex.TSystem;
 using VelmeMex.TSystem.IO;
 using VelmeMex.SourceCode;

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using VelmeMex.WindowsForms;
-using VelmeMex.Utilities;
 
 namespace VelmeMex.Tests
 {

@@ -9,11 +9,8 @@ using Infragistics.Win.UltraWinGrid;
 using Microsoft.VisualStudio.TestTools.UnitTesting;
 using VelmeMex.TSystem;
 using VelmeMex.TSystem.Collections;
-using VelmeMex.TSystem.Reflection;
 using Infragistics.Win.UltraWinToolbars;
 using VelmeMex.TSystem.Text;
-using VelmeMex.TSystem.WindowsForms;
-using VelmeMex.WindowsForms.Infragistics.UltraWinTree;
 
 namespace VelmeMex.Tests {
     public static class Util {

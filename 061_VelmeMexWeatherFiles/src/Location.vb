@@ -137,7 +137,7 @@ Partial Public Class Location
 
 #Region " Properties "
 
-	Public Property guid As Guid
+	Public Property guid As Guid Implements ISerializable.guid
 		Get
 			Return Me._guid
 		End Get
@@ -501,7 +501,7 @@ Partial Public Class Location
 			Dim values(23) As Double
 			' Hours are 1-based: hour h fills slot h - 1, and hours missing from the TeAir
 			' stay 0. Values are requested in Celsius.
-			For Each hourly As TeAirHourly In GetTeAirOfMonth(month, wallcolor, Units.Temperature.Celsius).HourlyValues
+			For Each hourly As TeAirHourly In GetTeAirOfMonth(month, wallcolor, Units.Temperature.CelsiusDegrees).HourlyValues
 				values(hourly.Hour - 1) = hourly(orien)
 			Next
 			Return values

@@ -13,13 +13,13 @@ Imports VelmeMex.Units
 ''' value has one decimal and no effective limits.
 ''' </summary>
 Public Class TeAirHourly
-    Inherits ISerializable
+    Implements ISerializable
 
     ''' <summary>
     ''' A new identifier is created for every constructed instance. Two objects with identical
     ''' data still get different values here.
     ''' </summary>
-    Public Property guid As System.Guid = System.Guid.NewGuid()
+    Public Property guid As System.Guid = System.Guid.NewGuid() Implements ISerializable.guid
 
     ''' <summary>
     ''' Declared with a default of 1 and limits of 1 to 24, so hours are one-based.
@@ -237,9 +237,9 @@ Public Class TeAirHourly
 End Class
 
 Public Class ToAir
-    Inherits ISerializable
+    Implements ISerializable
 
-    Public Property guid As System.Guid = System.Guid.NewGuid()
+    Public Property guid As System.Guid = System.Guid.NewGuid() Implements ISerializable.guid
 
     Private _Location As New ObjectReference()
     ''' <summary>
@@ -287,7 +287,7 @@ End Class
 ''' <summary>
 ''' One month of climate values for one location. Nothing here ties Month to any hourly data.
 ''' </summary>
-Public Class Weather : Inherits ISerializable
+Public Class Weather : Implements ISerializable
     ''' <summary>
     ''' A new identifier is created on construction. The public setter lets it be replaced, for
     ''' example to keep an existing identity.
@@ -325,7 +325,7 @@ Public Class Weather : Inherits ISerializable
     ''' </summary>
     Private _DailyRangeSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "N2", Decimal.MinValue, Decimal.MaxValue, Decimal.One, "", "", False, "", SchemaInfo.PropType.Calculated, False, "")
 
-    Public Property guid As System.Guid
+    Public Property guid As System.Guid Implements ISerializable.guid
         Get
             Return _guid
         End Get

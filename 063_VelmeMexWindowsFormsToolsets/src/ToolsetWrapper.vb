@@ -195,7 +195,7 @@ Public Class ToolsetWrapper
 
     Private Sub UpdateMenu(ByVal Menu As Menu)
         Dim ribbonTool As ToolBase
-        Using en As List(Of Tool).Enumerator = Menu.Tools.GetEnumerator
+        Using en As IEnumerator(Of Tool) = Menu.Tools.GetEnumerator
             Do While en.MoveNext
 
                 Dim tool As Tool = en.Current
@@ -218,7 +218,7 @@ Public Class ToolsetWrapper
         ' Footer tools are added only while the footer is empty. Once it has been filled, later
         ' changes to Menu.FooterTools are ignored.
         If _ToolbarsManager.Ribbon.ApplicationMenu.FooterToolbar.Tools.Count = 0 Then
-            Using en As List(Of Tool).Enumerator = Menu.FooterTools.GetEnumerator
+            Using en As IEnumerator(Of Tool) = Menu.FooterTools.GetEnumerator
                 Do While en.MoveNext
                     Dim tool As Tool = en.Current
                     Dim i As ToolBase = AddTool(tool)
@@ -231,7 +231,7 @@ Public Class ToolsetWrapper
 
     Private Sub UpdateTitleBar(ByVal titlebar As TitleBar, ByVal DeleteExisting As Boolean)
         Dim ribbonTool As ToolBase = Nothing
-        Using en As List(Of Tool).Enumerator = titlebar.Tools.GetEnumerator
+        Using en As IEnumerator(Of Tool) = titlebar.Tools.GetEnumerator
             Do While en.MoveNext
 
                 Dim tool As Tool = en.Current
@@ -280,7 +280,7 @@ Public Class ToolsetWrapper
         Dim ribbonTool As ToolBase
         ' Right-side tools are only ever added here. Existing ones are not updated, moved or
         ' removed.
-        Using en As List(Of Tool).Enumerator = ribbon.ToolsRight.GetEnumerator
+        Using en As IEnumerator(Of Tool) = ribbon.ToolsRight.GetEnumerator
             Do While en.MoveNext
 
                 Dim tool As Tool = en.Current
@@ -399,7 +399,7 @@ Public Class ToolsetWrapper
         End If
         ribbonGroup.DialogBoxLauncherKey = toolsetGroup.DialogButtonKey
         Dim ribbonTool As ToolBase = Nothing
-        Using en As List(Of Tool).Enumerator = toolsetGroup.Tools.GetEnumerator
+        Using en As IEnumerator(Of Tool) = toolsetGroup.Tools.GetEnumerator
             Do While en.MoveNext
 
                 Dim tool As Tool = en.Current
@@ -870,7 +870,7 @@ Public Class ToolsetWrapper
         End If
         If TypeOf Tool Is PopupGallery Then
             Dim t2 As PopupGalleryTool = CType(t, PopupGalleryTool)
-            Using en As Generic.List(Of PopupGallery.GalleryItem).Enumerator = CType(Tool, PopupGallery).Items.GetEnumerator
+            Using en As IEnumerator(Of PopupGallery.GalleryItem) = CType(Tool, PopupGallery).Items.GetEnumerator
                 While en.MoveNext
                     Dim galleryItem As PopupGallery.GalleryItem = en.Current
                     Dim g As GalleryToolItem = New GalleryToolItem(galleryItem.Key)
@@ -883,7 +883,7 @@ Public Class ToolsetWrapper
                     t2.Items.Add(g)
                 End While
             End Using
-            Using en As Generic.List(Of Tool).Enumerator = CType(Tool, PopupGallery).Tools.GetEnumerator
+            Using en As IEnumerator(Of Tool) = CType(Tool, PopupGallery).Tools.GetEnumerator
                 While en.MoveNext
                     Dim child As Tool = en.Current
                     AddTool(child)

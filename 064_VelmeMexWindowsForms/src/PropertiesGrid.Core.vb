@@ -399,9 +399,13 @@ Partial Public Class PropertiesGrid
         cell.EndEdit(Not applyChanges)
     End Sub
 
-    Public Sub EndEdit()
+    ''' <summary>
+    ''' Ends the active edit keeping its value; True when no cell is left in edit mode.
+    ''' </summary>
+    Public Function EndEdit() As Boolean
         EndActiveEdit(True)
-    End Sub
+        Return Not IsInEdit
+    End Function
 
 #End Region
 

@@ -142,7 +142,7 @@ namespace VectorDraw.Professional.vdCollections
     }
 
     [Serializable]
-    public class vdHatchPatterns : vdNamedCollection<vdHatchPattern>
+    public partial class vdHatchPatterns : vdNamedCollection<vdHatchPattern>
     {
         public vdHatchPatterns() : base(h => h.Name) { }
     }

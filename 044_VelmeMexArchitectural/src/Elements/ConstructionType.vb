@@ -177,6 +177,16 @@ Namespace Elements
             End Set
         End Property
 
+        ''' <summary>
+        ''' The code and name, as shown in combo boxes: "T1 - Brick wall".
+        ''' </summary>
+        Public ReadOnly Property Description As String
+            Get
+                If String.IsNullOrEmpty(Code) Then Return Name
+                Return String.Format("{0} - {1}", Code, Name)
+            End Get
+        End Property
+
         Public Property Comments As String
             Get
                 Return _Comments.Value

@@ -173,7 +173,7 @@ Public Class NeighboringBuilding
     <PropertyCategoryAttribute(PropertyCategory.General)>
     <LocalizedNamesAttribute("Opacity",
                              "Βαθμός αδιαφάνειας")>
-    Public Property Opacity As Integer Implements IHasTransparency.Opacity
+    Public Property Opacity As Integer
         Get
             Return Me._Opacity.Value
         End Get

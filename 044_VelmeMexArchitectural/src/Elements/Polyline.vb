@@ -74,7 +74,7 @@ Public Class Overlap
     End Function
 End Class
 
-Public Class Polyline
+Public Class PolylineElement
     Inherits Element
     Implements IHasResources, INeedsInitialization
 
@@ -244,7 +244,7 @@ Public Class Polyline
             _ActiveVertex = value
         End Set
     End Property
-    Public ReadOnly Overrides Property Grips As List(Of VelmeMex.Geometry.aPoint)
+    Public ReadOnly Overrides Property Grips As List(Of aPoint)
         Get
             Return _Grips
         End Get
@@ -301,7 +301,7 @@ Public Class Polyline
         ' changes.
         _BoundingBox = New Geometry.Box({fez})
     End Sub
-    Public Overrides Function GetOutline(Document As VectorDraw.Professional.vdObjects.vdDocument, color As System.Drawing.Color, mouseDownPoint As VelmeMex.Geometry.aPoint) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+    Public Overrides Function GetOutline(Document As VectorDraw.Professional.vdObjects.vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         Dim ret As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         ' The outline is always drawn closed, even for an open polyline.
         ret.Add(fez.ToVdPolyline(Document, color, VdConstLineWeight.vdLnWt000, Geometry.Polyline.ClosedFlagArgument.Closed))

@@ -125,13 +125,13 @@ Public Class Roof
         End Set
     End Property
 
-    Public ReadOnly Property Area As Double Implements IHasConstructionType.Area
+    Public ReadOnly Property Area As Double
         Get
             Return 0
         End Get
     End Property
 
-    Public ReadOnly Property U As Double Implements IHasConstructionType.U
+    Public ReadOnly Property U As Double
         Get
             ' With no construction type the U value falls back to the fixed 2.
             If ConstructionType Is Nothing Then Return 2 Else Return ConstructionType.U

@@ -756,7 +756,7 @@ Public Class Slab
         End Get
     End Property
 
-    Public Function Shades(surface As Surface) As Boolean
+    Public Function Shades(surface As Surface) As Boolean Implements IOverhangShadingElement.Shades
         Dim footprint As Line = surface.OuterPolyline.GetFootprint
         Dim footAfterCut = footprint.GetPartsInside(Me.OuterPolyline)
         Dim beyondCutAreEnclosed As Boolean = footprint.Points.All(Function(fp) OuterPolyline.BoundingBox.GetExpandedBy(1).Includes(fp)) 'Τα υπόλοιπα σημεία, εκτός της ράχης είναι εντός. Άρα δεν κόβονται. Καλύτερα να γίνει με την ενιαία ομαλή touched path, όμως εντάχθηκα γρήγορα και εθέλησα να λειτουργήσω με τον ανάλογο τρόπο.

@@ -139,6 +139,37 @@ Public Class Constants
     DASHDOT0
     DASHDOTDOT0
     INVISIBLE
+    ''' <summary>
+    ''' The line types of the older program's drawings, which ProjectConverterBase.ConvertVDLineType
+    ''' maps from their stored codes. They follow INVISIBLE, so the members above keep their numbers.
+    ''' </summary>
+    Type00_DOTLONG
+    Type01_DOTSHORT
+    Type02_DASH05
+    Type03_DASH10
+    Type04_DASHER10
+    Type05_Continuous
+    Type06_DASHX2
+    Type07_LOGM
+    Type08_DOTSHORT
+    Type09_DOTER15
+    Type10_DOTER20
+    Type11_DOTER20
+    Type12_DASHER20
+    Type13_DASHER15
+    Type14_DASHER11
+    Type15_DASH10
+    Type16_DASH15
+    Type17_DASH20
+    Type18_DASH24
+    Type19_DASH26
+    Type20_RECTANGLE
+    Type21_SOLIBEAM
+    Type22_SEWAGEPIPE
+    Type23_MANHOLE
+    Type25_FLOWSYMBOLS
+    Type26_PLINE
+    TypeUnknown
   End Enum
 
 

@@ -279,7 +279,7 @@ Namespace Pricing
         Public Sub New()
         End Sub
 
-        Public Sub New(model As Model, SelectedSupplierItem As SupplierItem)
+        Public Sub New(model As Model, Optional SelectedSupplierItem As SupplierItem = Nothing)
             ' The model's Table must be set, since the family and manufacturer are copied from it.
             _Category.Value = CInt(Manager.Instance.GetModelCategory(model))
             _ModelGUID.Value = model.guid.ToString()
@@ -308,7 +308,7 @@ Namespace Pricing
         End Property
 
         Private _guid As Guid = Guid.NewGuid
-        Public Property guid As Guid
+        Public Property guid As Guid Implements ISerializable.guid
             Get
                 Return _guid
             End Get

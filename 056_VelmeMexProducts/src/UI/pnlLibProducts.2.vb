@@ -60,7 +60,6 @@ Partial Public Class pnlLibProducts
 
 #Region "TREE STUFF"
 
-    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
 
 #End Region 'TREE STUFF
 

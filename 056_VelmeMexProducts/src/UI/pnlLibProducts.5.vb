@@ -24,7 +24,6 @@ Namespace UI
 
 #Region " Interface "
 
-        Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 
 #End Region
 

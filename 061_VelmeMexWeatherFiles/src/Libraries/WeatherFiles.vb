@@ -68,11 +68,11 @@ Namespace Libraries
         ''' <summary>
         ''' The unit is changed first, so the refresh shows the new unit.
         ''' </summary>
-        Public Sub ConvertUnit(ByVal ToUnit As Integer) Implements IConvertibleUnit.ConvertUnit
+        Public Sub ConvertUnit(ByVal ToUnit As Integer) Implements ILibraryWithUnits.ConvertUnit
             Me.Units.setUnit(ToUnit, False)
             Me.Units.UpdateObjectViewUnits(Me)
         End Sub
-        Public Sub UpdateViewUnits() Implements IViewUnitSynchedObject.UpdateViewUnits
+        Public Sub UpdateViewUnits() Implements ILibraryWithUnits.UpdateViewUnits
             Me.Units.UpdateObjectViewUnits(Me)
         End Sub
 #End Region
@@ -96,7 +96,7 @@ Namespace Libraries
         ''' Regions are matched by reference, so pass an instance taken from Regions, not an equal
         ''' copy.
         ''' </summary>
-        Public ReadOnly Property CountriesOfRegion(ByVal region As Category) As IList(Of Country)
+        Public ReadOnly Property Countries(ByVal region As Category) As IList(Of Country)
             Get
                 Return _Countries.GetItems(Function(item As Country) item.Region Is region, "", ListSortDirection.Ascending)
             End Get

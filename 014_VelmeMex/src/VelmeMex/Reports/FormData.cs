@@ -26,6 +26,8 @@ namespace VelmeMex.Reports
             this._GUID = Value;
         }
 
+        Guid ISerializable.guid { get { return get_guid(); } set { set_guid(value); } }
+
         private TList<Field> _Fields;
         private TString _Name;
 
@@ -114,6 +116,8 @@ namespace VelmeMex.Reports
             {
                 this._GUID = Value;
             }
+
+            Guid ISerializable.guid { get { return get_guid(); } set { set_guid(value); } }
 
             private TString _Name;
             private TString _Value;

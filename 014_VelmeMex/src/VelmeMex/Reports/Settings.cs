@@ -31,6 +31,8 @@ namespace VelmeMex.Reports
             this._guid = Value;
         }
 
+        Guid ISerializable.guid { get { return get_guid(); } set { set_guid(value); } }
+
         public Settings()
         {
             this._guid = Guid.NewGuid();
@@ -202,9 +204,9 @@ namespace VelmeMex.Reports
         private TBoolean _BothSidesPrinting;
         private TBoolean _AlternatingHeaderFooter;
 
-        public Constants.AutoCADVersions DrawingsDefaultFileType
+        public Drawings.Constants.AutoCADVersions DrawingsDefaultFileType
         {
-            get { return (Constants.AutoCADVersions)this._DrawingsDefaultFileType.Value; }
+            get { return (Drawings.Constants.AutoCADVersions)this._DrawingsDefaultFileType.Value; }
             set { this._DrawingsDefaultFileType.Value = (int)value; }
         }
 

@@ -1,6 +1,6 @@
 using System.Runtime.CompilerServices;
 using VelmeMex.Reflection;
-using Units;
+using static VelmeMex.Units;
 
 namespace VelmeMex.Reports
 {
@@ -36,7 +36,8 @@ namespace VelmeMex.Reports
         /// </summary>
         public static string Frmt(object obj, string path)
         {
-            return PropertiesUtil.GetPropertySchemaInfo(RuntimeHelpers.GetObjectValue(obj), path).Format;
+            int currentUnit = -1;
+            return PropertiesUtil.GetPropertySchemaInfo(RuntimeHelpers.GetObjectValue(obj), path, ref currentUnit).Format;
         }
     }
 }

@@ -6,7 +6,7 @@ namespace VelmeMex.Win32
 {
     public class Registry
     {
-        public static string GetRegistryValue(string keyName, string valueName, string defaultValue)
+        public static string GetRegistryValue(string keyName, string valueName, string defaultValue = "")
         {
             string result = defaultValue;
             // Registry.GetValue returns null when the key is missing, so the default is kept; a

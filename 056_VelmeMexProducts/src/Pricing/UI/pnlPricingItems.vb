@@ -235,13 +235,13 @@ Public Class pnlPricingItems
     Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged
 #End Region
 
-    Public Event DeleteRibbonGroupTools(ByVal sender As Object, ByVal GroupName As String) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
-    Public Event FocusRibbonTab(ByVal sender As Object, ByVal TabKey As String) Implements IHasToolSet.FocusRibbonTab
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
 
-    Public Event GetTool(ByVal sender As Object, ByVal ToolKey As String, ByRef Retval As Tool) Implements IHasToolSet.GetTool
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
 
-    Public Event UpdateVisualisedToolset(sender As Object, ToolsetKey As String) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
 
     Public Event GenericEvent(sender As Object, ByVal name As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
 

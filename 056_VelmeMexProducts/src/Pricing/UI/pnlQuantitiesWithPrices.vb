@@ -104,7 +104,7 @@ Public Class pnlQuantitiesWithPrices
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ' The tool state changes for every key, but only ViewBOQ and ViewLOM switch the items
         ' list.
         ToolSet.UpdateToolState(ToolKey, e)
@@ -165,11 +165,11 @@ Public Class pnlQuantitiesWithPrices
 
     Public Event DataChanged(cmd As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
 
-    Public Event DeleteRibbonGroupTools(name As String) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
-    Public Event FocusRibbonTab() Implements IHasToolSet.FocusRibbonTab
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
 
-    Public Event GetTool(tool As XTool) Implements IHasToolSet.GetTool
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
 
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
 

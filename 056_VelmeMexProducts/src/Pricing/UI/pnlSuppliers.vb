@@ -30,11 +30,11 @@ Public Class pnlSuppliers
     Public Event SuppliersChanged(sender As Object, CurrentSuppliers As IList(Of Supplier))
     Public Event DefaultCategorySupplierChanged(sender As Object, category As Categories, OldSupplier As Supplier, NewSupplier As Supplier)
     Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged
-    Public Event DeleteRibbonGroupTools(sender As System.Object, RibbonGroupKey As System.String) Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
-    Public Event FocusRibbonTab(sender As System.Object, TabKey As System.String) Implements Toolsets.IHasToolSet.FocusRibbonTab
-    Public Event GetTool(sender As Object, ToolKey As String) Implements Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(sender As System.Object, ToolsetName As System.String) Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Public Event GenericEvent(sender As Object, cmd As String, args As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event DeleteRibbonGroupTools As Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements Toolsets.IHasToolSet.FocusRibbonTab
+    Public Event GetTool As Toolsets.IHasToolSet.GetToolEventHandler Implements Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 #End Region
 
     Public Sub New(RibbonTabKey As String, ProductPricing As IProductPricingCatalogue)
