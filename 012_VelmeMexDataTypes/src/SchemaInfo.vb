@@ -50,6 +50,127 @@ Public Class SchemaInfo
         ''' A yes/no choice, edited in a combo box.
         ''' </summary>
         YesNo = BooleanCombo
+        ''' <summary>
+        ''' A number, edited as a number.
+        ''' </summary>
+        [Number] = NumericUpDown
+        [Numeric] = NumericUpDown
+        [Integer] = NumericUpDown
+        [Length] = NumericUpDown
+        [Factor] = NumericUpDown
+        [DecimalQuantity] = NumericUpDown
+        [CalculatedQuantity] = NumericUpDown
+        [Voltage] = NumericUpDown
+        [ThermalResistance] = NumericUpDown
+        [Dimension] = NumericUpDown
+        [PhysicalProperty] = NumericUpDown
+        ''' <summary>
+        ''' An ordinary or computed value, shown and edited as text.
+        ''' </summary>
+        [Standard] = Text
+        [String] = Text
+        [Basic] = Text
+        [Ordinary] = Text
+        [Name] = Text
+        [Default] = Text
+        [Param] = Text
+        [Solution_Parameter] = Text
+        [Optional_Normal] = Text
+        [Mandatory_Normal] = Text
+        [Primitive] = Text
+        [Data] = Text
+        [Other] = Text
+        [Commercial] = Text
+        [Editable] = Text
+        [ReadWrite] = Text
+        [Variable] = Text
+        [Project] = Text
+        [Settings] = Text
+        [CalculatorSetting] = Text
+        [Internal] = Text
+        [Auto] = Text
+        [Unknown] = Text
+        [UnknownConstraints] = Text
+        [NotSet] = Text
+        [version1] = Text
+        [MustBe] = Text
+        [Μέγεθος] = Text
+        [Cat_UserData] = Text
+        [Calculated] = Text
+        [Computed] = Text
+        [CalculatedValue] = Text
+        [ReadOnlyText] = Text
+        [Readonly] = Text
+        [Read_Only] = Text
+        [ReadOnlyNumber] = Text
+        [ReadOnlyString] = Text
+        [Read] = Text
+        [Static] = Text
+        [Fix] = Text
+        [Fixed] = Text
+        [Dependent] = Text
+        [Indirect] = Text
+        [Linked] = Text
+        [Visible] = Text
+        [VisibleProperty] = Text
+        [Visibility] = Text
+        [Hidden] = Text
+        [DoNotStore] = Text
+        [LocStrPermanent] = Text
+        [Geometry] = Text
+        [Fields] = Text
+        ''' <summary>
+        ''' A yes/no value, edited in a combo box.
+        ''' </summary>
+        [YesOrNo] = BooleanCombo
+        [Bool] = BooleanCombo
+        [Logical] = BooleanCombo
+        [UnitYesNo] = BooleanCombo
+        [BooleanNative_YesOrNoThings] = BooleanCombo
+        [BooleanYesNoString] = BooleanCombo
+        [YesNoChoice] = BooleanCombo
+        [YesNo_Table] = BooleanCombo
+        ''' <summary>
+        ''' A colour, edited with a colour picker.
+        ''' </summary>
+        [Color] = ColorPicker
+        [flColor] = ColorPicker
+        [PropTypeColor] = ColorPicker
+        [ColorSystemNamed] = ColorPicker
+        ''' <summary>
+        ''' A value picked from a list, edited in a combo box.
+        ''' </summary>
+        [List] = Combobox
+        [DropDown] = Combobox
+        [ComboOption] = Combobox
+        [Enumerator] = Combobox
+        [Enum] = Combobox
+        [PropTypeEnumeration] = Combobox
+        [GetProduct] = Combobox
+        [ObjectFromTable] = Combobox
+        [FlagLookUp_Table] = Combobox
+        [DisplaySelection] = Combobox
+        [EnumeratedDecimalBrowseString] = Combobox
+        [LineType] = Combobox
+        [LineWeight] = Combobox
+        [Hatch] = Combobox
+        [HatchPattern] = Combobox
+        [AddVdHatchPattern] = Combobox
+        [FontStyle] = Combobox
+        ''' <summary>
+        ''' A file, picked with a file dialog.
+        ''' </summary>
+        [File] = Filepath
+        [stImage] = Filepath
+        ''' <summary>
+        ''' A long text, edited over several lines.
+        ''' </summary>
+        [stMultiText] = MultilineText
+        [PropTypeMultiLine] = MultilineText
+        ''' <summary>
+        ''' A date and time, edited with a date picker.
+        ''' </summary>
+        [TimeStamp] = DatePicker
     End Enum
 
     Private Shared SchemaInfos As New List(Of SchemaInfo)

@@ -38,7 +38,7 @@ Public Class Section
     ''' </summary>
     ''' <param name="AllMargins">If given, MarginTop, MarginBottom, MarginLeft and MarginRight will be set to the
     ''' same value. For setting each of them individually further below, this parameter may be omitted.</param>
-    Public Sub New(ByVal Title As String,
+    Public Sub New(Optional ByVal Title As String = "",
                    Optional ByVal PageOrientation As PageOrientations = PageOrientations.Portrait,
                    Optional ByVal PaperSize As PaperSizes = PaperSizes.A4, Optional ByVal AllMargins As Single = -1)
         _Title = Title

@@ -77,6 +77,8 @@ Public Class Style
         TocEntryLevel1 = 31
         TocEntryLevel2
         TocEntryLevel3
+        ''' <summary>The bookmarks a report puts before each of its parts: styled as the first level of the table of contents.</summary>
+        Index = TocEntryLevel1
 
         Custom = 100
     End Enum

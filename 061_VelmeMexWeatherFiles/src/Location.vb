@@ -36,7 +36,7 @@ Partial Public Class Location
        Private _Location As New TString("", True) ' Prefecture
 	Private _LocationEnglish As New TString("", True, "LOCATION_ENGLISH")
 
-	Private _Altitude As New TDoubleU(100.0, Units.Dimension.Altitude, "", "N2")
+	Private _Altitude As New TDoubleU(100.0, Units.Length.meter, "", "N2")
 	Private _Latitude As New TDouble(38.0, "", "N2")
 	Private _LatitudeType As New TInteger(0, , , , , , "LATITUDE_INDEX")
 	Private _Longitude As New TDouble(40.0, "", "N2")

@@ -62,6 +62,29 @@ Public Class Grids
     SingleBand
     Advanced
     Normal
+    Initial
+    Library
+    Browse
+    ReadOnlyGrid
+    [Select]
+    Selection
+    SelectionWithMultipleSelection
+    ScrollableSelectable
+    SingleRow
+    ViewSelect
+    Grid
+    NameDescription
+    SingleEdit
+    EditEnabled
+    Configuration
+    Management
+    Regular
+    RegularOrSelect
+    Standard
+    adding
+    AllowSaveLayout
+    DefaultLayoutMode
+    EditableGridStandardBehavior
   End Enum
 
   Public Shared Sub InitiateDisplayedColumns(Layout As UltraGridLayout,
@@ -169,7 +192,7 @@ Public Class Grids
     Select Case GridMode
       ' View and remove-only modes use RowSelect, so a click selects the row instead of opening a
       ' cell editor. The edit modes mark the active cell with a bold font and a black border.
-      Case Grids.GridMode.ViewOnly, Grids.GridMode.[ReadOnly], Grids.GridMode.View, Grids.GridMode.NoEdit, Grids.GridMode.ListOnly, Grids.GridMode.Selecter, Grids.GridMode.Cards, Grids.GridMode.Dialog, Grids.GridMode.MultiRowDetail, Grids.GridMode.Slave, Grids.GridMode.WithSortandFilter, Grids.GridMode.ActiveRow, Grids.GridMode.Big, Grids.GridMode.Grouped, Grids.GridMode.Layout, Grids.GridMode.Medium, Grids.GridMode.SingleChildren, Grids.GridMode.none, Grids.GridMode.DropDown
+      Case Grids.GridMode.ViewOnly, Grids.GridMode.[ReadOnly], Grids.GridMode.View, Grids.GridMode.NoEdit, Grids.GridMode.ListOnly, Grids.GridMode.Selecter, Grids.GridMode.Cards, Grids.GridMode.Dialog, Grids.GridMode.MultiRowDetail, Grids.GridMode.Slave, Grids.GridMode.WithSortandFilter, Grids.GridMode.ActiveRow, Grids.GridMode.Big, Grids.GridMode.Grouped, Grids.GridMode.Layout, Grids.GridMode.Medium, Grids.GridMode.SingleChildren, Grids.GridMode.none, Grids.GridMode.DropDown, Grids.GridMode.Initial, Grids.GridMode.Library, Grids.GridMode.Browse, Grids.GridMode.ReadOnlyGrid, Grids.GridMode.[Select], Grids.GridMode.Selection, Grids.GridMode.SelectionWithMultipleSelection, Grids.GridMode.ScrollableSelectable, Grids.GridMode.SingleRow, Grids.GridMode.ViewSelect, Grids.GridMode.Grid, Grids.GridMode.NameDescription
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
@@ -179,7 +202,7 @@ Public Class Grids
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
         Layout.Override.CellClickAction = Global.Infragistics.Win.UltraWinGrid.CellClickAction.RowSelect
-      Case Grids.GridMode.EditOnly, Grids.GridMode.Editor, Grids.GridMode.ColumnConfigurator, Grids.GridMode.[Edit], Grids.GridMode.Editable, Grids.GridMode.EditMode, Grids.GridMode.CheckboxSelection, Grids.GridMode.ReadOnlyEditable, Grids.GridMode.SingleRowInForm, Grids.GridMode.Options
+      Case Grids.GridMode.EditOnly, Grids.GridMode.Editor, Grids.GridMode.ColumnConfigurator, Grids.GridMode.[Edit], Grids.GridMode.Editable, Grids.GridMode.EditMode, Grids.GridMode.CheckboxSelection, Grids.GridMode.ReadOnlyEditable, Grids.GridMode.SingleRowInForm, Grids.GridMode.Options, Grids.GridMode.SingleEdit, Grids.GridMode.EditEnabled, Grids.GridMode.Configuration
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
@@ -197,7 +220,7 @@ Public Class Grids
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
         Layout.Override.ActiveCellAppearance.BorderColor = System.Drawing.Color.Black
         Layout.Override.ActiveCellAppearance.FontData.Bold = DefaultableBoolean.True
-      Case Grids.GridMode.FullControl, Grids.GridMode.ReadWrite, Grids.GridMode.DataManipulator, Grids.GridMode.EditWithInsertAndDelete, Grids.GridMode.Allfunctions, Grids.GridMode.[Default], Grids.GridMode.Extended, Grids.GridMode.SingleBand, Grids.GridMode.Advanced, Grids.GridMode.Normal
+      Case Grids.GridMode.FullControl, Grids.GridMode.ReadWrite, Grids.GridMode.DataManipulator, Grids.GridMode.EditWithInsertAndDelete, Grids.GridMode.Allfunctions, Grids.GridMode.[Default], Grids.GridMode.Extended, Grids.GridMode.SingleBand, Grids.GridMode.Advanced, Grids.GridMode.Normal, Grids.GridMode.Management, Grids.GridMode.Regular, Grids.GridMode.RegularOrSelect, Grids.GridMode.Standard, Grids.GridMode.adding, Grids.GridMode.AllowSaveLayout, Grids.GridMode.DefaultLayoutMode, Grids.GridMode.EditableGridStandardBehavior
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.FixedAddRowOnTop

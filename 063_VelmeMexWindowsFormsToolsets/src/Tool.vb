@@ -99,6 +99,10 @@ Public MustInherit Class Tool
         ImageOnly = 1
         Normal = 2
         Large = 3
+        ''' <summary>
+        ''' Medium in a narrow ribbon group and large where there is room: drawn large.
+        ''' </summary>
+        MediumAndLarge = Large
     End Enum
 
     Protected _Size As ToolSize

@@ -143,9 +143,9 @@ Partial Public Class PropertiesGrid
                     Case TypeOf lValueEditor Is EditorWithCombo
                         Dim lEditor As EditorWithCombo = lValueEditor
                         If lPropData.AllowEdit Then
-                            lEditor.ButtonDisplayStyle = Global.Infragistics.Win.ButtonDisplayStyle.OnMouseEnter
+                            lEditor.ButtonDisplayStyle = Global.Infragistics.Win.UltraWinGrid.ButtonDisplayStyle.OnMouseEnter
                         Else
-                            lEditor.ButtonDisplayStyle = Global.Infragistics.Win.ButtonDisplayStyle.Always
+                            lEditor.ButtonDisplayStyle = Global.Infragistics.Win.UltraWinGrid.ButtonDisplayStyle.Always
                         End If
 
                     Case TypeOf lValueEditor Is EmbeddableEditorButtonBase

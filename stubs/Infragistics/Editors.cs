@@ -21,7 +21,7 @@ namespace Infragistics.Win
     {
         public EditorButtonsCollection ButtonsRight { get; } = new EditorButtonsCollection();
         public EditorButtonsCollection ButtonsLeft { get; } = new EditorButtonsCollection();
-        public ButtonDisplayStyle ButtonDisplayStyle { get; set; }
+        public Infragistics.Win.UltraWinGrid.ButtonDisplayStyle ButtonDisplayStyle { get; set; }
         public event BeforeEditorButtonDropDownEventHandler BeforeEditorButtonDropDown;
         public event EditorButtonEventHandler EditorButtonClick;
         public void PerformEditorButtonClick(EditorButtonBase b) { EditorButtonClick?.Invoke(this, new EditorButtonEventArgs(b, null)); }

@@ -106,7 +106,7 @@ namespace Infragistics.Win.UltraWinTree
         public int Index { get { return ColumnSet == null ? -1 : ColumnSet.Columns.IndexOf(this); } }
         public UltraTreeNodeColumnHeader Header { get; } = new UltraTreeNodeColumnHeader();
         public UltraTreeColumnLayoutInfo LayoutInfo { get; } = new UltraTreeColumnLayoutInfo();
-        public ButtonDisplayStyle ButtonDisplayStyle { get; set; }
+        public Infragistics.Win.UltraWinGrid.ButtonDisplayStyle ButtonDisplayStyle { get; set; }
         public void PerformAutoResize(ColumnAutoSizeMode mode) { }
         public object Tag { get; set; }
     }

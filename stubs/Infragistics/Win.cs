@@ -20,7 +20,6 @@ namespace Infragistics.Win
     public enum VAlign { Default, Top, Middle, Bottom }
     public enum Alpha { Default, UseAlphaLevel, Opaque, Transparent }
     public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Borderless, Office2003ToolbarButton, PopupBorderless, ScenicRibbonButton, VisualStudio2005ToolBoxButton, WindowsVista, WindowsVistaButton, WindowsXPCommandButton, Office2010Button }
-    public enum ButtonDisplayStyle { Always, OnMouseEnter, OnMouseHover, OnFocus, Never, OnMouseEnterOrFocus }
     public enum EmbeddableElementDisplayStyle { Default, Standard, Office2000, Office2003, Office2007, WindowsVista, Office2010 }
     public enum DrawPhase { None = 0, BeforeDrawElement = 1, AfterDrawElement = 2, BeforeDrawBackColor = 4, AfterDrawBackColor = 8, BeforeDrawImageBackground = 16, AfterDrawImageBackground = 32, BeforeDrawImage = 64, AfterDrawImage = 128, BeforeDrawBorders = 256, AfterDrawBorders = 512, BeforeDrawForeground = 1024, AfterDrawForeground = 2048, BeforeDrawChildElements = 4096, AfterDrawChildElements = 8192, BeforeDrawTheme = 16384, AfterDrawTheme = 32768, BeforeDrawFocus = 65536, AfterDrawFocus = 131072 }
     public enum ConversionDirection { EditorToOwner, OwnerToEditor, EditorToDisplay, DisplayToEditor }
@@ -33,10 +32,18 @@ namespace Infragistics.Win
 
     /// <summary>How an element looks: colours, image, alignment. Plain data.</summary>
     [Serializable]
-    public class Appearance : ICloneable
+    public class Appearance : AppearanceBase
     {
         public Appearance() { }
-        public Appearance(string key) { Key = key; }
+        public Appearance(string key) : base(key) { }
+    }
+
+    /// <summary>The settings every appearance has.</summary>
+    [Serializable]
+    public class AppearanceBase : ICloneable
+    {
+        public AppearanceBase() { }
+        public AppearanceBase(string key) { Key = key; }
         public string Key { get; set; }
         public Color BackColor { get; set; } = Color.Empty;
         public Color BackColor2 { get; set; } = Color.Empty;
@@ -70,12 +77,12 @@ namespace Infragistics.Win
         public object Tag { get; set; }
         public DefaultableBoolean ThemedElementAlpha { get; set; }
         public bool HasFontData { get { return FontData.Name != null || FontData.SizeInPoints > 0 || FontData.Bold != DefaultableBoolean.Default; } }
-        public void Reset() { var a = new Appearance(); a.CopyTo(this); }
+        public void Reset() { var a = new Appearance(); ((AppearanceBase)a).CopyTo(this); }
         public void ResetBackColor() { BackColor = Color.Empty; }
         public void ResetForeColor() { ForeColor = Color.Empty; }
         public void ResetImage() { Image = null; }
         public object Clone() { var a = new Appearance(Key); CopyTo(a); return a; }
-        void CopyTo(Appearance a)
+        void CopyTo(AppearanceBase a)
         {
             a.BackColor = BackColor; a.BackColor2 = BackColor2; a.ForeColor = ForeColor; a.BorderColor = BorderColor;
             a.BackGradientStyle = BackGradientStyle; a.TextHAlign = TextHAlign; a.TextVAlign = TextVAlign;
@@ -114,6 +121,20 @@ namespace Infragistics.Win
         public float SizeInPoints { get; set; }
         public void Reset() { Bold = Italic = Underline = Strikeout = DefaultableBoolean.Default; Name = null; SizeInPoints = 0; }
     }
+
+    /// <summary>How text is turned: its angle and flow.</summary>
+    public class TextOrientationInfo
+    {
+        public TextOrientationInfo() { }
+        public TextOrientationInfo(int degrees, TextFlowDirection flow) { Degrees = degrees; FlowDirection = flow; }
+        public int Degrees { get; set; }
+        public TextFlowDirection FlowDirection { get; set; }
+        public static TextOrientationInfo Horizontal { get { return new TextOrientationInfo(0, TextFlowDirection.Horizontal); } }
+        public static TextOrientationInfo Horizontal45Degrees { get { return new TextOrientationInfo(45, TextFlowDirection.Horizontal); } }
+        public static TextOrientationInfo Horizontal90Degrees { get { return new TextOrientationInfo(90, TextFlowDirection.Horizontal); } }
+        public static TextOrientationInfo Vertical { get { return new TextOrientationInfo(0, TextFlowDirection.Vertical); } }
+    }
+    public enum TextFlowDirection { Horizontal, Vertical }
 
     /// <summary>Collection of named appearances.</summary>
     public class AppearancesCollection : List<Appearance>
@@ -246,6 +267,8 @@ namespace Infragistics.Win
         public bool Enabled { get; set; } = true;
         public virtual string Text { get; set; }
         public object GetContext() { return Context; }
+        /// <summary>The row, cell or header under this element, when it is one.</summary>
+        public Infragistics.Shared.ISelectableItem SelectableItem { get { return Context as Infragistics.Shared.ISelectableItem; } }
         public object GetContext(Type type) { return GetContext(type, true); }
         public object GetContext(Type type, bool checkParentElementContexts)
         {

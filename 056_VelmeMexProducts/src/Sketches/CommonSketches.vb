@@ -4,9 +4,9 @@ Namespace Sketches
 Partial Public Class CommonSketches
 
     Const RIGHT = 0 'in radiants
-    Const UP = Math.PI / 2 'in radiants
-    Const LEFT = Math.PI '180°
-    Const DOWN = -Math.PI / 2 '-90°
+    Const UP = System.Math.PI / 2 'in radiants
+    Const LEFT = System.Math.PI '180°
+    Const DOWN = -System.Math.PI / 2 '-90°
 
     Public Shared Function InsertThreadPointsAcrossSegment_NEW(pA As Point, pB As Point, P As Double) As List(Of Point)
         Dim Pts As New List(Of Point)

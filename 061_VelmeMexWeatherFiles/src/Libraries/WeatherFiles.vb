@@ -96,9 +96,18 @@ Namespace Libraries
         ''' Regions are matched by reference, so pass an instance taken from Regions, not an equal
         ''' copy.
         ''' </summary>
-        Public ReadOnly Property Countries(ByVal region As Category) As IList(Of Country)
+        Default Public ReadOnly Property CountriesOfRegion(ByVal region As Category) As IList(Of Country)
             Get
                 Return _Countries.GetItems(Function(item As Country) item.Region Is region, "", ListSortDirection.Ascending)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The countries of one region, as CountriesOfRegion.
+        ''' </summary>
+        Public ReadOnly Property Countries(ByVal region As Category) As IList(Of Country)
+            Get
+                Return CountriesOfRegion(region)
             End Get
         End Property
 #End Region

@@ -511,7 +511,7 @@ Public Class pnlLibWeatherFiles
     ''' <summary>
     ''' After every tool update, map visibility follows the ShowMap state button.
     ''' </summary>
-    Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As ToolStateChangedEventArgs)
+    Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
         MapVisible = CType(_Toolset.GetTool("ShowMap"), StateButton).Checked
     End Sub
@@ -1346,7 +1346,7 @@ Public Class pnlLibWeatherFiles
 #Region " Clipboard "
 
     Private Function HaveDataForPaste() As Boolean
-        Return Util.ClipboardContainsData("LibLocations")
+        Return WindowsForms.Util.ClipboardContainsData("LibLocations")
     End Function
 
 #End Region

@@ -26,7 +26,7 @@ Namespace UI
         Private WithEvents _xGridRadiation As XGrid
         Private _Locked As Boolean = False
 
-        Private ReadOnly Property Strings(p1 As String, ParamArray param As String()) As String
+        Default Friend ReadOnly Property Strings(p1 As String, ParamArray param As String()) As String
             Get
                 ' Returns a placeholder before the constructor has created _Controls, so a missing
                 ' lookup list shows up as text instead of an exception.
@@ -87,8 +87,6 @@ Namespace UI
             End Set
         End Property
 
-        Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
-
         Public Sub New(units As Units)
             ' This call is required by the designer.
             InitializeComponent()
@@ -148,7 +146,7 @@ Namespace UI
             _xGridSHGF.SetInitiateGridMethod(AddressOf InitiateGridSHGF)
         End Sub
 
-        Public Sub Localize(Language As String)
+        Public Sub Localize(Language As String) Implements ILocalizable.Localize
             ChangeUnitLabelsToProjectUnits(_Units, Me)
 
             _Controls.CurrentUnits = _Units.GetUnitDescriptions(False)

@@ -16,13 +16,7 @@ Imports VelmeMex.WindowsForms.XControls
 Namespace UI
 Partial Public Class pnlLocation
   Inherits System.Windows.Forms.UserControl
-  Implements IReceivesActions, ILocalizable, IDataChanger, IRaisesGenericEvent
-
-  ''' <summary>
-  ''' This one event serves as both IDataChanger.DataChanged and IRaisesGenericEvent.GenericEvent,
-  ''' so every raise reaches subscribers of either interface.
-  ''' </summary>
-  Public Event DataChanged As VelmeMex.Undo.IDataChanger.DataChangedEventHandler Implements VelmeMex.Undo.IDataChanger.DataChanged, VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
+  Implements IReceivesActions, VelmeMex.WindowsForms.ILocalizable, IDataChanger, IRaisesGenericEvent
 
 #Region "Weather Files' Tree"
 

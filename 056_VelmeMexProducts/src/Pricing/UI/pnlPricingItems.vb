@@ -127,7 +127,7 @@ Public Class pnlPricingItems
         End Get
     End Property
 
-    Public Property HelpTopic As String = "project/bill-of-quantities" Implements IHasToolSet.HelpTopic
+    Public Property HelpTopic As String = "project/bill-of-quantities"
 
     Private _RibbonTabKey As String = "TabQuantities"
 
