@@ -94,7 +94,7 @@ Public MustInherit Class frmRefLibraries
         End Get
     End Property
 
-    Private _WaitForm As WaitForm 'Show long progress
+    Private _WaitForm As VelmeMex.WindowsForms.WaitForm 'Show long progress
 
 #Region "Constructor and destructor"
 

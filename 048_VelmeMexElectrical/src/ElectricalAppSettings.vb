@@ -66,11 +66,11 @@ Public Class ElectricalAppSettings
     ''' <summary>
     ''' Backed by an integer that converts to and from the enum.
     ''' </summary>
-    Public Property ProjectStandard() As Elements.ElectricalStandard
+    Public Property ProjectStandard() As ElectricalStandard
         Get
             Return _ProjectStandard.Value
         End Get
-        Set(ByVal Value As Elements.ElectricalStandard)
+        Set(ByVal Value As ElectricalStandard)
             _ProjectStandard.Value = Value
         End Set
     End Property

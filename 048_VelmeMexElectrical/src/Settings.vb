@@ -201,11 +201,11 @@ Public Class Settings
             _Project = value
         End Set
     End Property
-    Public Property Standard As Elements.ElectricalStandard
+    Public Property Standard As ElectricalStandard
         Get
             Return _Standard.Value
         End Get
-        Set(value As Elements.ElectricalStandard)
+        Set(value As ElectricalStandard)
             ' The value must be stored before Select Case, because the Case reads it back through
             ' the Standard getter.
             _Standard.Value = value
@@ -213,11 +213,11 @@ Public Class Settings
             ' grouping and discards any edited grouping. IEC60364 and ELOT60364 share one
             ' grouping. Unknown values fall back to HD384.
             Select Case Standard
-                Case VelmeMex.Electrical.Elements.ElectricalStandard.HD384
+                Case ElectricalStandard.HD384
                     DefaultGrouping = Elements.GroupingHD384.LowVoltageGrouping
-                Case VelmeMex.Electrical.Elements.ElectricalStandard.IEC60364, VelmeMex.Electrical.Elements.ElectricalStandard.ELOT60364
+                Case ElectricalStandard.IEC60364, ElectricalStandard.ELOT60364
                     DefaultGrouping = Elements.GroupingIEC60364.LowVoltageGrouping
-                Case VelmeMex.Electrical.Elements.ElectricalStandard.BS7671
+                Case ElectricalStandard.BS7671
                     DefaultGrouping = Elements.GroupingBS7671.LowVoltageGrouping
                 Case Else
                     DefaultGrouping = Elements.GroupingHD384.LowVoltageGrouping

@@ -29,12 +29,18 @@ Public Class Line
         ExtendThis = 1      'th__s_, th__s
         ExtendArg = 2       'thi_s_, thi__s_
         ExtendBoth = 3      'th__s_, th____s_
+        ''' <summary>This line extended, the argument only within its ends.</summary>
+        LimitedToArgument = ExtendThis
+        ''' <summary>Anywhere along both lines, extended.</summary>
+        all = ExtendBoth
     End Enum
 
     Public Enum FatteningDirection
         Middle
         Left
         Right
+        ''' <summary>To both sides: the same as Middle.</summary>
+        Both = Middle
     End Enum
 
 #End Region

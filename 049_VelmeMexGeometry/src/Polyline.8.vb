@@ -23,6 +23,9 @@ Partial Public Class Polyline
         LeaveAsIs = 1
         Closed = 2
         Open = 3
+        ''' <summary>The polyline's own flag decides: the same as LeaveAsIs.</summary>
+        Auto = LeaveAsIs
+        DoesNotMatter = LeaveAsIs
     End Enum
 
 End Class

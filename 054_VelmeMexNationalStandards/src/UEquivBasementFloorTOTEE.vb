@@ -31,7 +31,7 @@ Public Class UEquivBasementFloorTOTEE
 	Private _Dim30 As TDouble = New TDouble(Nothing, "", "", Decimal.MinValue, Decimal.MaxValue, 1, "col9", "", True, "", VelmeMex.DataTypes.SchemaInfo.PropType.Fields, False, VelmeMex.DataTypes.SchemaInfo.Exceptions.NotVersionable + ", SingleLine")
 #End Region
 #Region " Properties "
-  Public Property guid() As System.Guid
+  Public Property guid() As System.Guid Implements ISerializable.guid
     Get
       Return Me._guid
     End Get

@@ -90,7 +90,7 @@ Public Class PipingSystem
     ''' An empty or whitespace-only stored name falls back to the localized system name. Setting ""
     ''' therefore restores the default name.
     ''' </summary>
-    Property Name As String Implements DataTypes.IIdentifiable.Name
+    Property Name As String
         Get
             If _Name.Value.Trim = "" Then
                 Return Description

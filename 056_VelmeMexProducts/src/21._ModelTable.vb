@@ -911,13 +911,13 @@ Public MustInherit Class ModelTable
             ' extension becomes the name.
             Dim Filename = System.Guid.NewGuid.ToString
             If Image <> "" Then
-                Filename = IO.Path.GetFileName(Image)
+                Filename = System.IO.Path.GetFileName(Image)
             End If
             Dim Path = CombinePaths(FolderPath, Filename)
             Try
                 ' Image is repointed and the base64 data cleared only after Save succeeds. Any
                 ' exception is swallowed and leaves both unchanged, and the caller is never told.
-                IO.Directory.CreateDirectory(FolderPath)
+                System.IO.Directory.CreateDirectory(FolderPath)
                 ImageBitmap.Save(Path)
                 Image = Path
                 If ClearBase64Data Then
@@ -930,13 +930,13 @@ Public MustInherit Class ModelTable
             ' Same naming rule as for the main image.
             Dim Filename = System.Guid.NewGuid.ToString
             If DimensionDrawing <> "" Then
-                Filename = IO.Path.GetFileName(DimensionDrawing)
+                Filename = System.IO.Path.GetFileName(DimensionDrawing)
             End If
             Dim Path = CombinePaths(FolderPath, Filename)
             Try
                 ' Same order as for the main image: the path and base64 data change only after a
                 ' successful Save.
-                IO.Directory.CreateDirectory(FolderPath)
+                System.IO.Directory.CreateDirectory(FolderPath)
                 DimensionDrawingBitmap.Save(Path)
                 DimensionDrawing = Path
                 If ClearBase64Data Then

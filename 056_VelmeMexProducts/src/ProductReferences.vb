@@ -72,14 +72,14 @@ Public Class ProductReferenceUsingPropertyNames
     Public Property ProductTable As ModelTable Implements IProductReference.ProductTable
         Get
             ' An unresolvable path reads as Nothing instead of throwing.
-            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, TableProperty)
+            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, TableProperty, Nothing)
             If p IsNot Nothing Then
                 Return CType(p.GetValue(ObjectWithReference, Nothing), ModelTable)
             End If
             Return Nothing
         End Get
         Set(value As ModelTable)
-            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, TableProperty)
+            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, TableProperty, Nothing)
             If p IsNot Nothing AndAlso p.CanWrite Then
                 ' A value of an incompatible type is silently not written.
                 If value Is Nothing OrElse p.PropertyType.IsAssignableFrom(value.GetType) Then
@@ -98,14 +98,14 @@ Public Class ProductReferenceUsingPropertyNames
 
     Public Property ProductModel As Model Implements IProductReference.ProductModel
         Get
-            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, ModelProperty)
+            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, ModelProperty, Nothing)
             If p IsNot Nothing Then
                 Return CType(p.GetValue(ObjectWithReference, Nothing), Model)
             End If
             Return Nothing
         End Get
         Set(value As Model)
-            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, ModelProperty)
+            Dim p = VelmeMex.Reflection.PropertiesUtil.GetPropertyInfoFromPath(ObjectWithReference, ModelProperty, Nothing)
             If p IsNot Nothing AndAlso p.CanWrite Then
                 If value Is Nothing OrElse p.PropertyType.IsAssignableFrom(value.GetType) Then
                     p.SetValue(ObjectWithReference, value, Nothing)

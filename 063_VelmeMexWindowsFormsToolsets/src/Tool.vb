@@ -103,6 +103,14 @@ Public MustInherit Class Tool
         ''' Medium in a narrow ribbon group and large where there is room: drawn large.
         ''' </summary>
         MediumAndLarge = Large
+        ''' <summary>
+        ''' The names callers also use: Default is Default_; Small, Regular and Medium are a
+        ''' 16-pixel image with its caption, which the ribbon draws as Normal.
+        ''' </summary>
+        [Default] = Default_
+        Small = Normal
+        Regular = Normal
+        Medium = Normal
     End Enum
 
     Protected _Size As ToolSize

@@ -65,7 +65,7 @@ Partial Public Class PropertiesGrid
 				If e.Node.Cells("Value").Value Is Nothing Then
 					e.Node.Cells("Value").Value = ""
 				End If
-			Case EditorTypes.Button
+			Case EditorTypes.Button, EditorTypes.EditorButton
 				RaiseEvent PropertyButtonClicked(Me, pdata)
 				' A Button cell never stays in edit mode: the click is raised, then the edit ends
 				' at once.

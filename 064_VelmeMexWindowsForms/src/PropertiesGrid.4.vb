@@ -50,6 +50,7 @@ Partial Public Class PropertiesGrid
 		ObjectList = 12
 		EnumComboBox = 13
 		Picture = 14
+		EditorButton = 15
 		''' <summary>
 		''' SetProperties treats Undefined as "leave the editor type unchanged".
 		''' </summary>

@@ -236,7 +236,7 @@ Partial Public Class PropertiesGrid
                     NewNode.Expanded = True
                     FillSubProperties(NewNode, PropData)
 
-                Case EditorTypes.Button
+                Case EditorTypes.Button, EditorTypes.EditorButton
 
                     Dim textEditor As UltraTextEditor = New UltraTextEditor()
                     textEditor.Tag = NewNode

@@ -166,9 +166,9 @@ Public Class XComboBox
             Select Case use1
                 Case combo.Items(0).GetType() Is GetType(ComboBoxItem)
                     ' The item must convert to Long here.
-                    ComboBox.SetComboboxSelectedIndex(combo, CLng(item))
+                    Infragistics.Grids.ComboBox.SetComboboxSelectedIndex(combo, CLng(item))
                 Case combo.Items(0).GetType() Is GetType(ComboBoxIDItem)
-                    ComboBox.SetComboboxSelectedID(combo, item.ToString)
+                    Infragistics.Grids.ComboBox.SetComboboxSelectedID(combo, item.ToString)
                 Case combo.Items(0).GetType() Is GetType(XComboItem)
                     For Each i As XComboItem In combo.Items
                         ' Values match by Equals, and Nothing matches an item holding Nothing.

@@ -998,6 +998,7 @@ namespace Infragistics.Win.UltraWinToolbars
             ToolValueChanged?.Invoke(this, new ToolEventArgs(tool));
             Changed();
         }
+        internal void RaiseListToolClick(ListTool tool, ListToolItem item) { ToolClick?.Invoke(this, new ToolClickEventArgs(tool, item)); }
         internal void RaiseToolValueChanged(ToolBase tool) { ToolValueChanged?.Invoke(this, new ToolEventArgs(tool)); }
         internal void RaiseBeforeRibbonTabSelected(BeforeRibbonTabSelectedEventArgs e) { BeforeRibbonTabSelected?.Invoke(this, e); }
         internal void RaiseAfterRibbonTabSelected(RibbonTab tab) { AfterRibbonTabSelected?.Invoke(this, new RibbonTabEventArgs(tab)); Changed(); }
@@ -1199,6 +1200,18 @@ namespace Infragistics.Win.UltraWinToolbars
             {
                 if (!t.VisibleResolved) continue;
                 if (t.InstanceProps.IsFirstInGroup && items.Count > 0) items.Add(new ToolStripSeparator());
+                if (t is ListTool lt)
+                {
+                    // A list tool shows its items as entries; a click reports the item.
+                    foreach (var li in lt.ListToolItems)
+                    {
+                        var entry = new ToolStripMenuItem(li.Text) { Name = li.Key, Tag = li };
+                        var captured = li;
+                        entry.Click += (s, e) => m.RaiseListToolClick(lt, captured);
+                        items.Add(entry);
+                    }
+                    continue;
+                }
                 var mi = new ToolStripMenuItem(t.CaptionResolved, ImageOf(t)) { Name = t.Key, Enabled = t.EnabledResolved, Tag = t };
                 if (t is PopupMenuTool pm) FillMenu(m, mi.DropDownItems, pm.Tools);
                 else

@@ -701,7 +701,8 @@ namespace Infragistics.Win.UltraWinTree
             if (set == null || set.Columns.Count == 0) return node.Text;
             var parts = set.Columns.Where(c => c.Visible).Select(c => node.Cells[c].Text).Where(t => t.Length > 0);
             var cells = string.Join("  |  ", parts);
-            return node.Text.Length == 0 ? cells : (cells.Length == 0 ? node.Text : node.Text + "  |  " + cells);
+            // With columns the cells are the node's display; its text shows only when they are empty.
+            return cells.Length == 0 ? node.Text : cells;
         }
         public void Render()
         {

@@ -74,7 +74,7 @@ namespace VectorDraw.Professional.Control
 namespace vdControls
 {
     /// <summary>The framed drawing control: a plain UserControl holding a VectorDrawBaseControl.</summary>
-    public class vdFramedControl : UserControl
+    public partial class vdFramedControl : UserControl
     {
         private readonly VectorDraw.Professional.Control.VectorDrawBaseControl _base;
 

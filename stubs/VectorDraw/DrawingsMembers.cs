@@ -19,7 +19,7 @@ using VectorDraw.Professional.vdPrimaries;
 namespace VectorDraw.Professional.vdObjects
 {
     [Serializable]
-    public class vdPrint
+    public partial class vdPrint
     {
         /// <summary>The paper chosen by SelectPaper, by name (e.g. "A4").</summary>
         public string PaperName { get; private set; } = "";
@@ -245,7 +245,7 @@ namespace VectorDraw.Professional.vdObjects
     }
 
     /// <summary>Asks the user to pick on screen; the stand-in has no one to pick, so nothing is picked.</summary>
-    public class vdActionUtility
+    public partial class vdActionUtility
     {
         public StatusCode getUserEntity(ref vdFigure figure, ref gPoint pickPoint)
         {

@@ -36,6 +36,7 @@ namespace VectorDraw.Geometry
         public void Add(gPoint p) { base.Add(p as Vertex ?? new Vertex(p)); }
         public void Add(double x, double y, double z, double bulge) { base.Add(new Vertex(x, y, z, bulge)); }
         public void Add(double x, double y, double z) { base.Add(new Vertex(x, y, z)); }
+        public void Add(double x, double y) { base.Add(new Vertex(x, y, 0)); }
         public void AddItem(gPoint p) { Add(p); }
         public void RemoveAll() { Clear(); }
         public void InsertAt(int i, gPoint p) { Insert(i, p as Vertex ?? new Vertex(p)); }

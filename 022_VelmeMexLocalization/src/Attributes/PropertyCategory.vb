@@ -16,5 +16,7 @@ Public Enum PropertyCategory
 	<LocalizedTexts("Fire protection", "Πυρασφάλεια")> FireProtection
 	<LocalizedTexts("Pipe tag", "Ετικέτα σωλήνα")> Tag
 	<LocalizedTexts("Ground", "Έδαφος")> Ground
+	<LocalizedTexts("Geometry", "Γεωμετρία")> Geometry
+	<LocalizedTexts("Other", "Λοιπά")> Rest
 End Enum
 End Namespace

@@ -21,7 +21,7 @@ Public Class frmUnhandledException
 
         _tex = tex
 
-        Util.Localize(Me, _Strings, False)
+        Localization.WindowsForms.Util.Localize(Me, _Strings, False)
 
         Me.LabelUnkownError.Text = _Strings.LocalizedString("LabelUnkownError")
 

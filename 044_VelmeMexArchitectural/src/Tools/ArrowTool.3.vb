@@ -20,7 +20,6 @@ Partial Public Class ArrowTool
 
 #End Region
 
-    Private ReadOnly Property Units As Units
 
     ''' <summary>
     ''' A new Mover is built on every access, so each align, distribute or move call gets one made

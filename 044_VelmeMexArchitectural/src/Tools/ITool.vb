@@ -36,6 +36,14 @@ Namespace Tools
         ''' handler for one is not attached to the other.
         ''' </summary>
         Event UpdateVisualisedToolset(ByVal t As Object, ByVal DeleteExisting As Boolean)
+        ReadOnly Property Name As String
+        ReadOnly Property Toolset As Global.VelmeMex.WindowsForms.Toolsets.Toolset
+        ReadOnly Property ContextMenu As ContextMenuStrip
+        ReadOnly Property CommandSet As List(Of String)
+        ''' <summary>
+        ''' The element type the tool creates (Nothing for tools that create none).
+        ''' </summary>
+        ReadOnly Property TypeOfElementsCreated As Type
     End Interface
     ''' <summary>
     ''' Callbacks through which the host keeps a tool's construction-type gallery in step with

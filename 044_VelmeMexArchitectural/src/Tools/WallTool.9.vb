@@ -37,8 +37,6 @@ Namespace Tools
             CreateWall_FromPolyline = 5
         End Enum
 
-        Private Property ConstructionType As ConstructionType
-        Private ReadOnly Property Floor As Floor
 
 #Region "ITool implementation"
         Public ReadOnly Property CommandSet As List(Of String)
@@ -69,9 +67,6 @@ Namespace Tools
             End Get
         End Property
         Public Sub ClearActionDrawFigures() Implements ITool.ClearActionDrawFigures
-
-        End Sub
-        Public Sub PrefilterCommand(cmd As Command) Implements ITool.PrefilterCommand
 
         End Sub
 

@@ -24,7 +24,6 @@ Partial Public NotInheritable Class Editor2D
     ''' <summary>
     ''' Raised when the visualized toolset needs to be updated
     ''' </summary>
-    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
 #End Region
 
 

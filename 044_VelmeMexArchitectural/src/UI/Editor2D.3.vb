@@ -25,9 +25,7 @@ Namespace UI
 	Partial Public NotInheritable Class Editor2D
 		Implements IReceivesActions, IHasToolSet, Undo.IDataChanger, WindowsForms.IRaisesGenericEvent, WindowsForms.IHasHelp
 
-		Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
 
-		Private Property _XPGrid As XPropertyGrid
 
         Private Sub FloorDeletedHandler(Floor As Floor)
             Dim sketch As Sketches.FloorSketch = GetFloorSketch(Floor)

@@ -18,7 +18,6 @@ Partial Public NotInheritable Class Editor2D
     Implements WindowsForms.IRaisesGenericEvent
     Implements WindowsForms.IHasHelp
 
-    Public Event UpdateVisualisedToolset As WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
 
 #Region "Private variables"
 

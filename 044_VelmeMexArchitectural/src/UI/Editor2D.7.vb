@@ -8,9 +8,6 @@ Partial Public NotInheritable Class Editor2D
     Implements VelmeMex.WindowsForms.IRaisesGenericEvent
     Implements VelmeMex.WindowsForms.IHasHelp
 
-    Public Event DataChanged As VelmeMex.Undo.IDataChanger.DataChangedEventHandler Implements VelmeMex.Undo.IDataChanger.DataChanged
-    Public Event UpdateVisualisedToolset As VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Public Event GenericEvent As VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
 
 #Region "IReceivesActions Interface"
 

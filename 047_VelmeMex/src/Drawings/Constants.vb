@@ -42,6 +42,9 @@ Public Class Constants
     DiagonalB = 5
     DiagonalF = 6
     Cross = 36
+    ''' <summary>The names of the engine's hatch indexes: no hatch, and the first (solid).</summary>
+    ciHTNone = None
+    ciHT0 = Solid
 
   End Enum
 
@@ -88,6 +91,20 @@ Public Class Constants
     LightGreen = 80
     LightBlue = 150
     LightPurple = 190
+    ''' <summary>
+    ''' The names of the engine's pen indexes (ciPENn is pen n), and the default pen: Undefined and
+    ''' ciPENColor draw with the layer's colour.
+    ''' </summary>
+    ciPEN0 = 0
+    ciPEN1 = 1
+    ciPEN4 = 4
+    ciPEN5 = 5
+    ciPEN8 = 8
+    ciPEN80 = 80
+    ciPENDarkRed = Red
+    ciPENColor = ByLayer
+    Undefined = ByLayer
+    DarkGray = DarkGrey
 
   End Enum
 
@@ -170,6 +187,8 @@ Public Class Constants
     Type25_FLOWSYMBOLS
     Type26_PLINE
     TypeUnknown
+    ''' <summary>The engine's line type index 24: continuous (SOLID).</summary>
+    ciLT24 = SOLID
   End Enum
 
 
@@ -243,6 +262,10 @@ Public Class Constants
     DXF2004 = 1
     DXF2000 = 2
     DXF12 = 3
+    ''' <summary>Other names for the DWG versions: R2000, and 2018 saved as the newest here (2013).</summary>
+    R2000 = DWG2000
+    vR2000 = DWG2000
+    AutoCAD2018 = DWG2013
 
   End Enum
 

@@ -154,6 +154,65 @@ Public Enum CursorType
     ' Summary:
     '     Plus cursor.
     Add = 47
+    '
+    ' Summary:
+    '     The other names the tools call the cursors by. Each is the cursor above that shows
+    '     the same thing: drawing (Pencil), moving (MovingObject), pointing and picking (Arrow),
+    '     grips (OverGrip), refused (Forbidden), cutting (Apart), snapping (Magnet).
+    Cross = Pencil
+    Crosshair = Pencil
+    CrossHairCursor = Pencil
+    CrossArrow = Pencil
+    Arrow_Cross = Pencil
+    SnapDisableCrosshair = Pencil
+    DrawingArea = Pencil
+    createArea = PolyFill
+    PEN = Pencil
+    Line = Pencil
+    Polyline = Pencil
+    Wall = Pencil
+    Quadratic = Pencil
+    DrawEdit = Pencil
+    WindowIcon = Window
+    Move = MovingObject
+    MoveGrip = OverGrip
+    Grab = PanOn
+    Grabbing = MovingObject
+    hShapeDrag = MovingObject
+    SelectMove = Move4Ways
+    [Default] = Arrow
+    normal = Arrow
+    NoActionCursor = Arrow
+    LeftPointer = Arrow
+    ArrowPointerWhite = Arrow
+    [Select] = Arrow
+    SelectObject = Arrow
+    ClickToSelect = Arrow
+    Pick = Arrow
+    Pick_Custom = Arrow
+    Pick__Enforce_Pick_Filter = Arrow
+    SmallPickBox = Arrow
+    SquareOutline = Arrow
+    NoSnap = Arrow
+    Finger = PanOn
+    Hand = PanOn
+    hShapePointerHandOpen = PanOn
+    Disabled = Forbidden
+    No = Forbidden
+    [Error] = Invalid
+    FobidenSmall = Forbidden
+    Poof = Invalid
+    Cut = Apart
+    GripPointWhite = OverGrip
+    Grip = OverGrip
+    AddPlineVertex = Add
+    DeletePlineVertex = ArrowMinus
+    ConnectToWall = Magnet
+    InvisibleCursor = NoCursor
+    PointerLineIcon = ArrowDot
+    c2 = Pencil
+    c14 = Check
+    c17 = PolyFill
 End Enum
 
 End Namespace

@@ -116,6 +116,44 @@ Public Class Documents
         Return bmp
     End Function
 
+    ''' <summary>
+    ''' The box around the figures of the active layout; with visibleOnly, of its visible figures only.
+    ''' </summary>
+    Public Shared Function GetBoundingBox(Document As vdDocument, visibleOnly As Boolean) As Box
+        Return Document.ActiveLayOut.Entities.GetBoundingBox(visibleOnly, True)
+    End Function
+
+    ''' <summary>
+    ''' Asks where to save the document (suggestedFileName in defaultFolder, with filter, or a DWG
+    ''' filter when empty) and saves it there. OK when saved, with fullFileName the file written;
+    ''' Cancel when the user cancelled; Abort when saving failed, with fullFileName the reason. The
+    ''' stand-in engine writes its own drawing format whatever the version asked.
+    ''' </summary>
+    Public Shared Function SaveDocumentWithDialog(Document As vdDocument,
+                                                  suggestedFileName As String,
+                                                  defaultFolder As String,
+                                                  filter As String,
+                                                  version As Global.VelmeMex.Drawings.Constants.AutoCADVersions,
+                                                  ByRef fullFileName As String) As System.Windows.Forms.DialogResult
+        Using dlg As New System.Windows.Forms.SaveFileDialog()
+            dlg.Filter = If(String.IsNullOrWhiteSpace(filter) OrElse Not filter.Contains("|"), "DWG (*.dwg)|*.dwg", filter)
+            dlg.FileName = If(suggestedFileName, "")
+            If Not String.IsNullOrWhiteSpace(defaultFolder) AndAlso IO.Directory.Exists(defaultFolder) Then dlg.InitialDirectory = defaultFolder
+            If dlg.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return System.Windows.Forms.DialogResult.Cancel
+            Try
+                If Not Document.SaveAs(dlg.FileName) Then
+                    fullFileName = dlg.FileName
+                    Return System.Windows.Forms.DialogResult.Abort
+                End If
+                fullFileName = dlg.FileName
+                Return System.Windows.Forms.DialogResult.OK
+            Catch ex As Exception
+                fullFileName = ex.Message
+                Return System.Windows.Forms.DialogResult.Abort
+            End Try
+        End Using
+    End Function
+
     Private Shared Sub SetPenColor(fig As vdFigure, PenColor As PenColors)
         Select Case PenColor
             Case PenColors.ByLayer

@@ -144,11 +144,11 @@ Namespace Elements
         ''' offsets; the enum properties only cast them.
         ''' </summary>
         Private _GroupingType As New TInteger(1)
-        Public Property GroupingType As Electrical.GroupingTypes
+        Public Property GroupingType As GroupingTypes
             Get
                 Return CType(_GroupingType.Value, GroupingTypes)
             End Get
-            Set(ByVal newValue As Electrical.GroupingTypes)
+            Set(ByVal newValue As GroupingTypes)
                 _GroupingType.Value = CInt(newValue)
                 HandleChange("GroupingType")
             End Set
@@ -777,7 +777,7 @@ Namespace Elements
 
 #Region "Properties"
 
-        Public Overrides ReadOnly Property GetGroupingType() As Electrical.GroupingTypes
+        Public Overrides ReadOnly Property GetGroupingType() As GroupingTypes
             Get
                 Return GroupingType
             End Get

@@ -1,5 +1,25 @@
 Namespace Elements
+    ''' <summary>
+    ''' A protective device whose time-current curves are drawn and compared (tripping curves,
+    ''' selectivity): a switchgear material of a board, or a library device. Its pen (IDrwUI)
+    ''' colours its curve; Settings holds the adjustable settings the curves are built from.
+    ''' </summary>
     Public Interface IProtectiveDeviceCurves
+        Inherits DrawingObjects.IDrwUI
+        ''' <summary>The device's adjustable settings, from which its curves are built.</summary>
+        Property Settings As ProtectiveDeviceSettings
+        ''' <summary>The rated current In used on the curves, in A.</summary>
+        ReadOnly Property ProtectiveDeviceIn As Double
+        ''' <summary>The text of the device in a chart legend.</summary>
+        ReadOnly Property LegendLabel As String
+        ''' <summary>The text written along the device's curve.</summary>
+        ReadOnly Property CurveLabel As String
+        ''' <summary>The devices upstream of this one, nearest first; empty for a library device.</summary>
+        ReadOnly Property GetUpstreamDevices As List(Of IProtectiveDeviceCurves)
+        ''' <summary>The characteristics group (MCB, MCCB, fuse, relay) of the device.</summary>
+        ReadOnly Property CharacteristicsGroup As Libraries.CharacteristicsGroup
+        ''' <summary>The curve of the given kind, in A and s (or A²s).</summary>
+        ReadOnly Property Polyline(ByVal CurveKind As Libraries.CharacteristicDevice.CurvesTypes) As Geometry.Polyline
 #Region "Get Functions"
 #Region "fetch time-current characteristics (i.e. tripping times per current values)"
         ReadOnly Property TrippingTime(ByVal Current As Double) As TSystem.Tuple(Of Double, Double)

@@ -29,6 +29,8 @@ Namespace Elements
         ''' a Case in TypeName is labelled the same as Other.
         ''' </summary>
         Enum Types
+            ''' <summary>No type: as a filter it selects every group.</summary>
+            UnDefined = 0
             Voltage = 1
             phaseSequence = 2
             Continuity = 11

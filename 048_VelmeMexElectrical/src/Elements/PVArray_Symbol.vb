@@ -113,6 +113,8 @@ Namespace Elements
         Public Enum PVModulePosition
             Portrait
             Landscape
+            ''' <summary>A module standing upright is in portrait position.</summary>
+            Vertical = Portrait
         End Enum
         Private ReadOnly Property Project As ElectricalProject
             Get

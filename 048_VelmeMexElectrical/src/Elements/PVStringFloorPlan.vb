@@ -5,7 +5,7 @@ Imports VelmeMex.DataTypes
 Imports VelmeMex.Architectural
 Imports VelmeMex.Architectural.Sketches
 Imports VelmeMex.Architectural.Elements
-Imports VelmeMex.Electrical.PVArray_Symbol
+Imports VelmeMex.Electrical.Elements.PVArray_Symbol
 Imports VelmeMex.Electrical.Products
 Imports VelmeMex.Geometry
 Imports VelmeMex.Applications

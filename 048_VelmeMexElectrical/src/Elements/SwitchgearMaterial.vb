@@ -690,7 +690,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
 
 
     Private _Settings As ProtectiveDeviceSettings = New ProtectiveDeviceSettings
-    Public Property Settings() As ProtectiveDeviceSettings Implements Libraries.IProtectiveDeviceCurves.Settings
+    Public Property Settings() As ProtectiveDeviceSettings Implements IProtectiveDeviceCurves.Settings
         Get
             Return _Settings
         End Get
@@ -706,7 +706,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' of Circuit or BusBar falls to the default of 10. A main busbar uses its panel's incomer
     ''' current rather than its own.
     ''' </summary>
-    Public ReadOnly Property ProtectiveDeviceIn As Double Implements Libraries.IProtectiveDeviceCurves.In
+    Public ReadOnly Property ProtectiveDeviceIn As Double Implements IProtectiveDeviceCurves.ProtectiveDeviceIn
         Get
 
             If Me.ItemWithMaterials.GetType Is GetType(Circuit) Then
@@ -728,7 +728,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
         End Get
     End Property
 
-    Public ReadOnly Property LegendLabel As String Implements Libraries.IProtectiveDeviceCurves.LegendLabel
+    Public ReadOnly Property LegendLabel As String Implements IProtectiveDeviceCurves.LegendLabel
         Get
             Return String.Format("{0},  In={1:N0}A", Me.CharacteristicsGroup.Name, Me.ProtectiveDeviceIn)
         End Get
@@ -737,7 +737,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' An MCCB is labelled with its I1 setting. The cast relies on the LibMaterial setter having
     ''' installed MCCBSettings for MCCB groups.
     ''' </summary>
-    Public ReadOnly Property CurveLabel As String Implements Libraries.IProtectiveDeviceCurves.CurveLabel
+    Public ReadOnly Property CurveLabel As String Implements IProtectiveDeviceCurves.CurveLabel
         Get
             If Me.CharacteristicsGroup.IsMCCB Then
                 Dim st As MCCBSettings = CType(Me.Settings, MCCBSettings)
@@ -750,13 +750,13 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
         End Get
     End Property
 
-    Public Property LineColor As System.Drawing.Color = Nothing Implements Libraries.IProtectiveDeviceCurves.LineColor
+    Public Property LineColor As System.Drawing.Color = Nothing Implements IProtectiveDeviceCurves.LineColor
 
-    Public Property LineType As Drawings.Constants.LineTypes = Drawings.Constants.LineTypes.Continuous Implements Libraries.IProtectiveDeviceCurves.LineType
+    Public Property LineType As Drawings.Constants.LineTypes = Drawings.Constants.LineTypes.Continuous Implements IProtectiveDeviceCurves.LineType
 
-    Public Property LineWeight As Integer = 60 Implements Libraries.IProtectiveDeviceCurves.LineWeight
+    Public Property LineWeight As Integer = 60 Implements IProtectiveDeviceCurves.LineWeight
 
-    Public Property PenWidth As Double Implements Libraries.IProtectiveDeviceCurves.PenWidth
+    Public Property PenWidth As Double Implements IProtectiveDeviceCurves.PenWidth
 
 
 
@@ -952,7 +952,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' Collects the overcurrent devices of all upstream elements, skipping elements without one, in
     ''' the order the parent returns them.
     ''' </summary>
-    Public ReadOnly Property GetUpstreamDevices As List(Of IProtectiveDeviceCurves) Implements Libraries.IProtectiveDeviceCurves.GetUpstreamDevices
+    Public ReadOnly Property GetUpstreamDevices As List(Of IProtectiveDeviceCurves) Implements IProtectiveDeviceCurves.GetUpstreamDevices
         Get
             Dim _list As New List(Of IProtectiveDeviceCurves)
             For Each ch As BusbarElement In Me.ItemWithMaterials.GetRecursiveUpStreamBusbarElements(False)
@@ -1277,7 +1277,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
 
         End Get
     End Property
-    Public ReadOnly Property Polyline(ByVal CurveKind As Libraries.CharacteristicDevice.CurvesTypes) As Geometry.Polyline Implements Libraries.IProtectiveDeviceCurves.Polyline
+    Public ReadOnly Property Polyline(ByVal CurveKind As Libraries.CharacteristicDevice.CurvesTypes) As Geometry.Polyline Implements IProtectiveDeviceCurves.Polyline
         Get
             If Me.LibMaterial.ApplicationField <> Material.ApplicationsField.OverCurrentProtection Then Return New Geometry.Polyline
             ' The curve is scaled by the medium-to-low voltage ratio and the current transformer
@@ -1291,7 +1291,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' time. It returns (-1, -1) when the device is not overcurrent protection, the current lies
     ''' left of the curve, or no intersection is found.
     ''' </summary>
-    Public ReadOnly Property TrippingTime(ByVal Current As Double) As TSystem.Tuple(Of Double, Double) Implements Libraries.IProtectiveDeviceCurves.TrippingTime
+    Public ReadOnly Property TrippingTime(ByVal Current As Double) As TSystem.Tuple(Of Double, Double) Implements IProtectiveDeviceCurves.TrippingTime
         Get
             Dim result As New TSystem.Tuple(Of Double, Double)(-1, -1)
             Dim ch As New Drawings.Charts.CharacteristicsChart(280, 180, 0.01, 100000, "I [A]", 0.001, 10000, "t [s]")
@@ -1335,7 +1335,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' overcurrent protection, the current lies left of the curve, or no intersection is found.
     ''' Beyond the right end, the curve's top value is returned.
     ''' </summary>
-    Public ReadOnly Property LetThroughEnergy(ByVal Current As Double) As Double Implements Libraries.IProtectiveDeviceCurves.LetThroughEnergy
+    Public ReadOnly Property LetThroughEnergy(ByVal Current As Double) As Double Implements IProtectiveDeviceCurves.LetThroughEnergy
         Get
             Dim result As Double = -1
             Dim ch As New Drawings.Charts.CharacteristicsChart(280, 180, 0.01, 100000, "I [A]", 0.001, 10000, "t [s]")

@@ -52,7 +52,7 @@ Namespace Installations
         ''' loaded declaration keeps its identity across saves.
         ''' </summary>
         Private _GUID As Guid = Guid.NewGuid
-        Public Property guid() As System.Guid
+        Public Property guid() As System.Guid Implements ISerializable.guid
             Get
                 Return _GUID
             End Get
@@ -1056,7 +1056,7 @@ Namespace Installations
         ''' <summary>
         ''' Implements ISerializable.GetDataSchema.
         ''' </summary>
-        Public Function GetDataSchema() As SchemaInfo Implements ISerializable.GetDataSchema
+        Public Function GetDataSchema() As SchemaInfo
 
         End Function
 
@@ -1065,7 +1065,7 @@ Namespace Installations
         ''' matching call here and in DeSerialize. Otherwise it is not saved, or it keeps its
         ''' constructor default after loading. The result is always True.
         ''' </summary>
-        Public Function Serialize(ByVal Writer As XProjectXmlWriter) As Boolean Implements ISerializable.Serialize
+        Public Function Serialize(ByVal Writer As XProjectXmlWriter) As Boolean
             ' The GUID is written as an attribute of its own OWNER element, not through a typed
             ' field. DeSerialize reads it back by position as Attributes(0).
             Writer.BeginElement("OWNER")
@@ -1151,7 +1151,7 @@ Namespace Installations
         ''' Loads the fields written by Serialize. Nothing here catches exceptions, so a reader
         ''' failure propagates to the caller. On a normal return the result is always True.
         ''' </summary>
-        Public Function DeSerialize(ByVal Reader As XProjectXmlReader) As Boolean Implements ISerializable.DeSerialize
+        Public Function DeSerialize(ByVal Reader As XProjectXmlReader) As Boolean
             ' The GUID is taken from the first attribute of the OWNER element. This only works
             ' while Serialize writes GUID as the first attribute of that element.
             _GUID = CType(Reader.ReadElement("OWNER").Attributes(0).ValueGUID, Guid)

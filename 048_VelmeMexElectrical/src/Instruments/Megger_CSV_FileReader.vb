@@ -51,7 +51,7 @@ Public Class Megger_CSV_FileReader
         For i As Integer = rowIndex To datatable.Rows.Count - 1
             Dim dr As DataRow = datatable.Rows(i)
             Dim mBundle As MeasurementGroup = GetMeasurementGroup(dr, columnIndex)
-            mBook(Measurement.Types.all).Add(mBundle)
+            mBook(Elements.Measurement.Types.all).Add(mBundle)
         Next
 
         Return mBook
@@ -111,22 +111,22 @@ Public Class Megger_CSV_FileReader
 
 
 
-    Private Shared Function GetGroupType(s As String) As Measurement.Types
+    Private Shared Function GetGroupType(s As String) As Elements.Measurement.Types
         ' Only the first four characters decide the type. A first cell shorter than four
         ' characters throws.
         Select Case s.Substring(0, 4).ToLowerInvariant
             Case "riso"
-                Return Measurement.Types.Riso
+                Return Elements.Measurement.Types.Riso
             Case "low "
-                Return Measurement.Types.Continuity
+                Return Elements.Measurement.Types.Continuity
             Case "rcd-"
-                Return Measurement.Types.RCD_all
+                Return Elements.Measurement.Types.RCD_all
             Case "zloo"
-                Return Measurement.Types.ZLoop
+                Return Elements.Measurement.Types.ZLoop
             Case "zlin"
-                Return Measurement.Types.ZLINE
+                Return Elements.Measurement.Types.ZLINE
         End Select
-        Return Measurement.Types.Other
+        Return Elements.Measurement.Types.Other
     End Function
 
     Private Shared Function GetDatatable(filename As String) As DataTable

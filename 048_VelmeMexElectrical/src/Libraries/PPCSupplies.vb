@@ -31,7 +31,7 @@ Public Class PPCSupplies
     ''' </summary>
     ''' <param name="Voltage">The requested voltage</param>
     ''' <returns>A list of supplies with the requested Voltage</returns>
-    Default Public ReadOnly Property VoltageSupplies(ByVal Voltage As VelmeMex.Drawings.NodeTypeID) As TSystem.ComponentModel.ExtendedList(Of PPCSupply)
+    Default Public ReadOnly Property VoltageSupplies(ByVal Voltage As NodeTypeID) As TSystem.ComponentModel.ExtendedList(Of PPCSupply)
         Get
             ' A new list is built on every call. Changing it does not change Supplies, and no
             ' match gives an empty list.

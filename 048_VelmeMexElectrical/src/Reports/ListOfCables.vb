@@ -27,7 +27,7 @@ Namespace Reports
 
 		Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
-		Public Sub New(Document As Document, project As VelmeMex.Electrical.Projects.ElectricalProject, listPinakes As VelmeMex.TSystem.ComponentModel.ExtendedList(Of Elements.Pinakas))
+		Public Sub New(Document As Document, project As ElectricalProject, listPinakes As VelmeMex.TSystem.ComponentModel.ExtendedList(Of Elements.Pinakas))
 			MyBase.New("", PageOrientations.Portrait, PaperSizes.A4)
 			Title = _strings.LocalizedString("Title")
 			_project = project

@@ -1,16 +1,10 @@
 Namespace UI
     ''' <summary>
-    ''' Each Can function takes no arguments, so its answer depends only on the control's current
-    ''' state.
+    ''' A panel of the distribution tab. Its members (UpdateControls, Calculate, the Can functions
+    ''' and the areas) come from IDesignControl; each Can function takes no arguments, so its answer
+    ''' depends only on the control's current state.
     ''' </summary>
     Public Interface IDistributionControl
-        Sub UpdateControls()
-        Sub Calculate()
-        Function CanCut() As Boolean
-        Function CanCopy() As Boolean
-        Function CanPaste() As Boolean
-        Function CanPrint() As Boolean
-        Function CanProducePDF() As Boolean
-        Function CanProduceDWG() As Boolean
+        Inherits IDesignControl
     End Interface
 End Namespace

@@ -60,6 +60,22 @@ Namespace UI
         ''' Turns each sub-panel load without its own sub-node into a new panel, copying the load's
         ''' name, phases, cos f, power and cable data into it.
         ''' </summary>
+        ''' <summary>
+        ''' Runs the panel wizard (frmWizardCreatePanel) on the active panel. On OK the circuits and
+        ''' sub-busbars it builds are added as one undoable command, limited to the circuits the
+        ''' licence still allows on this panel.
+        ''' </summary>
+        Private Sub CreatePanelWizard()
+            Using frm As New frmWizardCreatePanel(ActivePinakas, _ES)
+                If frm.ShowDialog() <> DialogResult.OK Then Exit Sub
+                Dim remaining As Integer = System.Math.Max(0, Licensing.License.Instance.Restrictions.MaxFortiaPerPanel - ActivePinakas.AllCircuits.Count)
+                Dim cmd As Command = frm(remaining)
+                If cmd Is Nothing Then Exit Sub
+                RaiseEvent DataChanged(cmd, Me)
+                HandleUndoRedo("afterdo", cmd)
+            End Using
+        End Sub
+
         Private Sub CreateSubPanelsFromLoads()
             Dim lChanges As New List(Of UndoableChange)
             ' Answering No leaves the panel untouched.

@@ -1,4 +1,3 @@
-Imports VelmeMex.WindowsForms.Toolsets
 Imports Infragistics.Win.UltraWinTabControl
 Imports Infragistics.Win.Misc
 Imports VelmeMex.WindowsForms
@@ -13,7 +12,7 @@ Partial Class pnlNationalStandards
 
 
 	Inherits UserControl
-	Implements IReceivesActions, IHasHelp, IHasToolSet, ILocalizable, IDataChanger, IRaisesGenericEvent
+	Implements IReceivesActions, IHasHelp, Toolsets.IHasToolSet, ILocalizable, IDataChanger, IRaisesGenericEvent
 
 
 	Friend WithEvents tabLighting As UltraTabPageControl

@@ -3,7 +3,6 @@ Imports VelmeMex.Units
 Imports VelmeMex.Localization
 Imports VelmeMex.Applications
 Imports VelmeMex.Environment
-Imports VelmeMex.WindowsForms.Toolsets
 Imports VelmeMex.TSystem
 Imports VelmeMex.NationalStandards.Libraries
 
@@ -13,7 +12,7 @@ Partial Public Class pnlNationalStandards
     Inherits System.Windows.Forms.UserControl
     Implements IReceivesActions
     Implements IHasHelp
-    Implements IHasToolSet
+    Implements Toolsets.IHasToolSet
     Implements ILocalizable
     Implements Undo.IDataChanger
     Implements IRaisesGenericEvent
@@ -116,12 +115,12 @@ Partial Public Class pnlNationalStandards
     ''' from the interface member, but the delegate type must match or the Implements clause fails
     ''' to compile.
     ''' </summary>
-    Private Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
+    Private Event DeleteRibbonGroupTools As Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
     Private Event DataChanged As Undo.IDataChanger.DataChangedEventHandler Implements Undo.IDataChanger.DataChanged
     Private Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
-    Private Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
-    Private Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
-    Private Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
+    Private Event GetTool As Toolsets.IHasToolSet.GetToolEventHandler Implements Toolsets.IHasToolSet.GetTool
+    Private Event UpdateVisualisedToolset As Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Private Event FocusRibbonTab As Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements Toolsets.IHasToolSet.FocusRibbonTab
 
 #Region "Members"
     Private _HelpTopic As String
@@ -135,7 +134,7 @@ Partial Public Class pnlNationalStandards
     ''' The same WithEvents rule applies here: only the Toolset instance currently held in this
     ''' field delivers events to this panel's handlers.
     ''' </summary>
-    Friend WithEvents _Toolset As Toolset
+    Friend WithEvents _Toolset As Toolsets.Toolset
 
     Private _mode As pnlNationalStandards.Mode
     Private _std As NationalStandard

@@ -1628,11 +1628,11 @@ Namespace Elements
             Return accessory.HasAnyConnectionPoint(fixingPoints)
         End Function
 
-        Public Sub SetError(err As String) Implements Reflection.ISetErrorInfo.SetError
+        Public Sub SetError(err As String) Implements DataTypes.IHasErrorInfo.SetError
             _errInfo.SetError(err)
         End Sub
 
-        Public Sub SetPropertyError(propertyPath As String, err As String) Implements Reflection.ISetPropertyErrorInfo.SetPropertyError
+        Public Sub SetPropertyError(propertyPath As String, err As String) Implements DataTypes.IHasErrorInfo.SetPropertyError
             _errInfo.SetPropertyError(propertyPath, err)
         End Sub
 
@@ -1642,13 +1642,13 @@ Namespace Elements
         ''' </summary>
         Dim _errInfo As New VelmeMex.Reflection.ErrorInfo(Me)
 
-        Public ReadOnly Property [Error] As String Implements DataTypes.IHasPropertyErrorInfo.Error
+        Public ReadOnly Property [Error] As String Implements System.ComponentModel.IDataErrorInfo.Error
             Get
                 Return _errInfo.Error
             End Get
         End Property
 
-        Public ReadOnly Property Item(ByVal columnName As String) As String Implements DataTypes.IHasPropertyErrorInfo.Item
+        Public ReadOnly Property Item(ByVal columnName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
             Get
                 Return _errInfo(columnName)
             End Get

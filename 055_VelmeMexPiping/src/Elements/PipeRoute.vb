@@ -36,7 +36,7 @@ Namespace Elements
     ''' Gets GUID
     ''' </summary>
     ''' <returns></returns>
-    Public Property guid As Guid
+    Public Property guid As Guid Implements DataTypes.ISerializable.guid
       Get
         Return _guid
       End Get

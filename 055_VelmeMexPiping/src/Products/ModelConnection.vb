@@ -12,7 +12,7 @@ Public Class ModelConnection
     ''' A new identity is made for every instance, including copies.
     ''' </summary>
     Private _guid As Guid = Guid.NewGuid
-    Public Property guid As Guid Implements IHasResources.guid, VelmeMex.DataTypes.ISerializable.guid
+    Public Property guid As Guid Implements VelmeMex.DataTypes.ISerializable.guid
         Get
             Return _guid
         End Get
@@ -1040,7 +1040,7 @@ Public Class ModelConnection
     ''' undefined all give the inward one. Axis and any unlisted side always give (0,0,-1), whatever
     ''' the direction.
     ''' </summary>
-    Private Default ReadOnly Property GetSurfaceUnitVector(ByVal Direction As Directions) As Geometry.Point
+    Friend Default ReadOnly Property GetSurfaceUnitVector(ByVal Direction As Directions) As Geometry.Point
         Get
             Select Case Side
                 Case Sides.Left
@@ -1449,6 +1449,26 @@ Public Class ModelConnection
         Inlet = 1
         Outlet = 2
         SecondOutlet = 3
+        ' Directions of ports on product models (boilers, tanks, units) that are placed by side or
+        ' axis rather than by flow.
+        Up
+        Down
+        Forward
+        Backward
+        Inward
+        Outward
+        [In]
+        Out
+        Incoming
+        Outgoing
+        Outflow
+        Left
+        Right
+        LeftOfModel
+        RrightOfModel
+        Directional
+        DirectionX
+        DirectionY
     End Enum
 
     ''' <summary>

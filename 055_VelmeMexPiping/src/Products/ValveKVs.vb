@@ -13,7 +13,7 @@ Public Class ValveKVs
 
     Private _GUID As Guid = Guid.NewGuid
 
-    Property guid As Guid Implements DataTypes.IXRef.guid
+    Property guid As Guid Implements DataTypes.ISerializable.guid
         Get
             Return _GUID
         End Get
@@ -88,7 +88,7 @@ Public Class ValveKVs
         Implements ISerializable
 
         Protected _guid As Guid = Guid.NewGuid
-        Property guid As Guid Implements DataTypes.IXRef.guid
+        Property guid As Guid Implements DataTypes.ISerializable.guid
             Get
                 Return _guid
             End Get

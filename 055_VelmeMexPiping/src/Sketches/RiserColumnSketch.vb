@@ -38,7 +38,7 @@ Public Class RiserColumnSketch : Implements IRiserSketch
 
 
     Private _FiguresGroup As FiguresGroup
-    Private _BoundingBox As Box
+    Private _BoundingBox As VectorDraw.Geometry.Box
     Public Sub New(ByVal Document As VelmeMex.Drawings.Document, ByVal RiserSettings As RiserSettings, ByVal column As VelmeMex.Piping.Elements.RiserColumn, ByVal father As VelmeMex.Architectural.Elements.Element, ByVal floorPoints As Dictionary(Of Floor, VelmeMex.TSystem.Tuple(Of gPoint, gPoint)), Optional ByVal AddDHWColumn As Boolean = True)
         Me.Document = Document
         Me.RiserSettings = RiserSettings
@@ -75,7 +75,7 @@ Public Class RiserColumnSketch : Implements IRiserSketch
         End Get
     End Property
 
-    Public ReadOnly Property BoundingBox As Box Implements IRiserSketch.BoundingBox
+    Public ReadOnly Property BoundingBox As VectorDraw.Geometry.Box Implements IRiserSketch.BoundingBox
         Get
             Return _BoundingBox
         End Get

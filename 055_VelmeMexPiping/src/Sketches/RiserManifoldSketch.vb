@@ -36,7 +36,7 @@ Namespace Sketches
         Private _ConnectedAlreadyRoutes As List(Of PipeRoute) = New List(Of PipeRoute)
         Public SecondarySupplyPoints As List(Of gPoint) = New List(Of gPoint)
         Public SecondaryReturnPoints As List(Of gPoint) = New List(Of gPoint)
-        Private _BoundingBox As Box
+        Private _BoundingBox As VectorDraw.Geometry.Box
         Private _FiguresGroup As FiguresGroup
         Private _Strings As LocalizedStrings
 
@@ -659,7 +659,7 @@ Namespace Sketches
             End Get
         End Property
 
-        Public ReadOnly Property BoundingBox As Box Implements IRiserSketch.BoundingBox
+        Public ReadOnly Property BoundingBox As VectorDraw.Geometry.Box Implements IRiserSketch.BoundingBox
             Get
                 Return _BoundingBox
             End Get

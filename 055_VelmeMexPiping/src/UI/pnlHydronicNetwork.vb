@@ -268,7 +268,7 @@ Public Class pnlHydronicNetwork
 #End Region
 
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements Interfaces.IHasResxFiles.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
         Get
             Return Localization.ResourceFiles.GetResxFiles(Name)
         End Get

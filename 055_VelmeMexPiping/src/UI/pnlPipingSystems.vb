@@ -93,7 +93,7 @@ Public Class pnlPipingSystems
         UpdateControls()
     End Sub
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements INeedsResources.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Me.Name)
         End Get

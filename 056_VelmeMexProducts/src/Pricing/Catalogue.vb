@@ -30,7 +30,7 @@ Namespace Pricing
             ' libraries folder.
             Select Case type
                 Case 0
-                Case 9999
+                Case CType(9999, LibraryType)
                     Me.Filename = VelmeMex.Applications.Application.Current.Folders.UserLibrariesFolder("products_pricing_catalogue.lib")
             End Select
             Dim saveFile As Boolean = _pci.AddGenericSupplier()
@@ -281,7 +281,7 @@ Namespace Pricing
 
         Public Sub New(model As Model, Optional SelectedSupplierItem As SupplierItem = Nothing)
             ' The model's Table must be set, since the family and manufacturer are copied from it.
-            _Category.Value = CInt(Manager.Instance.GetModelCategory(model))
+            _Category.Value = CInt(Products.Manager.Instance.GetModelCategory(model))
             _ModelGUID.Value = model.guid.ToString()
             _Family.Value = model.Table.Name
             _ManufacturerName.Value = model.Table.ManufacturerName

@@ -13,6 +13,16 @@ Namespace UI
         Delegate Sub AfterModelSelectedEventHandler(ByVal sender As Object, ByVal model As Products.Model)
 
         ''' <summary>
+        ''' Raised when the user picks a model in the panel.
+        ''' </summary>
+        Event AfterModelSelected As AfterModelSelectedEventHandler
+
+        ''' <summary>
+        ''' The model picked in the panel; setting it selects that model.
+        ''' </summary>
+        Property ActiveModel As Products.Model
+
+        ''' <summary>
         ''' Performes a requested action.
         ''' </summary>
         ''' <param name="cmd">The command to execute.</param>

@@ -6,6 +6,21 @@ Namespace UI
     Public Interface IProductsContainer
         ReadOnly Property CanEdit() As Boolean
 
+        ''' <summary>
+        ''' The family whose models the container shows.
+        ''' </summary>
+        ReadOnly Property CurrentTable As ModelTable
+
+        ''' <summary>
+        ''' True when the shown family may not be changed.
+        ''' </summary>
+        ReadOnly Property Locked As Boolean
+
+        ''' <summary>
+        ''' The units the models are shown in.
+        ''' </summary>
+        ReadOnly Property Units As Units
+
         Function GetLibraryNode(ByVal node As System.Windows.Forms.TreeNode) As System.Windows.Forms.TreeNode
         ''' <summary>
         ''' Reports whether the given tree node is locked, alongside CanEdit for the container as a

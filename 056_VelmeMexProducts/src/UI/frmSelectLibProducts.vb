@@ -56,7 +56,7 @@ Public Class frmSelectLibProducts
 
         ' Table nodes are those whose name starts with "T:". If none is checked, the current table
         ' is returned instead, and the list is empty when there is none.
-        Dim nodes As List(Of TreeNode) = Treeview.GetCheckedTreeNodesWithPrefix(_pnlLibProducts.MyTree.Nodes, "T:", Nothing, True)
+        Dim nodes As List(Of TreeNode) = WindowsForms.Treeview.GetCheckedTreeNodesWithPrefix(_pnlLibProducts.MyTree.Nodes, "T:", Nothing, True)
         If nodes.Count > 0 Then
           For Each n As TreeNode In nodes
             Dim mt As ModelTable = CType(n.Tag, ModelTable)
@@ -153,7 +153,7 @@ Public Class frmSelectLibProducts
     _pnlLibProducts.Reload()
 
     If SelectedModel IsNot Nothing Then
-      _pnlLibProducts.MyTree.SelectedNode = Treeview.GetTreeNodeByTag(SelectedModel.Table, _pnlLibProducts.MyTree.Nodes)
+      _pnlLibProducts.MyTree.SelectedNode = WindowsForms.Treeview.GetTreeNodeByTag(SelectedModel.Table, _pnlLibProducts.MyTree.Nodes)
       _pnlLibProducts.CurrentModel = SelectedModel
     End If
 

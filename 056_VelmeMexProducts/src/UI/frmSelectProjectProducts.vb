@@ -79,7 +79,7 @@ Public Class frmSelectProjectProducts
 
     Public Sub New(ByVal Category As Categories, ByVal ProductTables As IEnumerable(Of ModelTable), ByVal project As IProjectWithProducts)
         Me.InitializeComponent()
-        _Controls = New WindowsForms.XControlList(Me, "pnlLibProducts", Application.Current.Language, False)
+        _Controls = New WindowsForms.XControlList(Me, "pnlLibProducts", Applications.Application.Current.Language, False)
         _Controls.Localize()
 
         Me._Category = Category
@@ -110,7 +110,7 @@ Public Class frmSelectProjectProducts
     Public Sub New(ByVal Category As Categories, ByVal project As IProjectWithProducts)
         Me.InitializeComponent()
         _Controls = New WindowsForms.XControlList(Me, "pnlLibProducts", False)
-        _Controls.Localize(Application.Current.Language)
+        _Controls.Localize(Applications.Application.Current.Language)
         _Category = Category
         _Units = project.Units
         _pnlProducts = New pnlProjectProducts(MyTree, project)

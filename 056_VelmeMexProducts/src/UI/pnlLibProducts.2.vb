@@ -31,7 +31,7 @@ Imports VectorDraw.Serialize
 Namespace UI
 Partial Public Class pnlLibProducts
     Inherits UserControl
-    Implements IDataChanger, ILocalizable, IHasHelp, IReceivesActions, Toolsets.IHasToolSet, IRaisesGenericEvent, IPanelWithVdraw, IProductsContainer
+    Implements IDataChanger, WindowsForms.ILocalizable, IHasHelp, IReceivesActions, Toolsets.IHasToolSet, IRaisesGenericEvent, IPanelWithVdraw, IProductsContainer
 
 #Region "Control variables"
 
@@ -110,7 +110,7 @@ Partial Public Class pnlLibProducts
                 ' category help topic.
                 If MyTree.SelectedNode.Name.StartsWith("C:") Then
                     Dim Id As Integer = WindowsForms.Treeview.GetNodeID(MyTree.SelectedNode)
-                    If Id > 0 Then hlpTopic = Contribute.Manager.Instance.HelpTopic(CType(Id, DataTypes.ApplicationType.GlobalApplication.Categories))
+                    If Id > 0 Then hlpTopic = Contribute.Manager.Instance.HelpTopic(CType(Id, Categories))
                 Else
                     Dim [lib] As ProductsLibrary = GetNodeLibrary(MyTree.SelectedNode, Libraries.LibraryType.ProductsLibary)
                     If Not [lib] Is Nothing Then
@@ -149,7 +149,7 @@ Partial Public Class pnlLibProducts
         End Set
     End Property
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements WindowsForms.ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Me.Name)
         End Get
@@ -350,11 +350,13 @@ Partial Public Class pnlLibProducts
 
         ' These three units are overridden on every reload, so they replace whatever the container
         ' supplied.
-        If Application.Current.Id = VelmeMex.DataTypes.ApplicationType.Application.Belvodor Then
-            _units.Unit_WaterPressureDrop = UnitsTypes.PressureDrop.mBar
-            _units.Unit_WaterFlowRate = UnitsTypes.FlowRate.kg_s
-            _units.Unit_WeightPerLengh = UnitsTypes.WeightPerLength.kg_m
-        End If
+        ' (Out of the build: the override is for a program that is not part of this code, whose
+        ' application id and units (ApplicationType, UnitsTypes) no part defines.)
+        'If Application.Current.Id = VelmeMex.DataTypes.ApplicationType.Application.Belvodor Then
+        '    _units.Unit_WaterPressureDrop = UnitsTypes.PressureDrop.mBar
+        '    _units.Unit_WaterFlowRate = UnitsTypes.FlowRate.kg_s
+        '    _units.Unit_WeightPerLengh = UnitsTypes.WeightPerLength.kg_m
+        'End If
 
         ' Libraries load only once in normal mode. SelectTable mode reloads them on every call.
         If Not _librariesLoaded Or PanelMode = Mode.SelectTable Then
@@ -453,7 +455,7 @@ Partial Public Class pnlLibProducts
         End If
     End Sub
 
-    Public Sub Localize(ByVal Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(ByVal Language As String) Implements WindowsForms.ILocalizable.Localize
 
         ' Unit labels are switched to project units before localizing, so the localized text uses
         ' the current units.

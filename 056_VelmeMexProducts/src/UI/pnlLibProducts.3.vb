@@ -48,7 +48,7 @@ Namespace UI
                     g.AddTool("DeleteModelsTable", _xControls.GetString("Tool_DeleteModelsTable"), _xControls.GetString("ToolTip_DeleteModelsTable"), Tool.ToolType.Button, "Common\table_delete_32.png", "Common\table_delete_32.png", Tool.ToolSize.Large)
                     g.AddTool("Wizard", _xControls.GetString("Tool_Wizard"), _xControls.GetString("ToolTip_Wizard"), Tool.ToolType.Button, "Common\wizard.png", "Common\wizard32.png", Tool.ToolSize.Large)
 
-                    MyToolset.Ribbon.Tab("TabLibProducts").Groups.AddRange(Of RibbonGroup)(
+                    MyToolset.Ribbon.Tab("TabLibProducts").Groups.AddRange(
                     {g,
                      RibbonGroups.GetLibraryViewGroup(VelmeMex.Applications.Application.Current.Language),
                      RibbonGroups.GetLibraryExportGroup(VelmeMex.Applications.Application.Current.Language),

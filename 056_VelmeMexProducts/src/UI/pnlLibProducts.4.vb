@@ -212,11 +212,11 @@ Namespace UI
 			Get
 				' Editing of non-user libraries needs both a debugger attached and the AllowEdit
 				' setting; without a debugger this is always False.
-				Return Debugger.IsAttached AndAlso Settings.Instance.AllowEdit
+				Return Debugger.IsAttached AndAlso Libraries.Settings.Instance.AllowEdit
 			End Get
 		End Property
 
-		Public ReadOnly Property CurrentTable As ModelTable
+		Public ReadOnly Property CurrentTable As ModelTable Implements IProductsContainer.CurrentTable
 			Get
 				Return _currentTable
 			End Get
@@ -226,7 +226,7 @@ Namespace UI
 				Return MyTree.Tree
 			End Get
 		End Property
-		ReadOnly Property Units As Units
+		ReadOnly Property Units As Units Implements IProductsContainer.Units
 			Get
 				Return _units
 			End Get
@@ -242,7 +242,7 @@ Namespace UI
 			End Get
 		End Property
 
-		ReadOnly Property Locked() As Boolean
+		ReadOnly Property Locked() As Boolean Implements IProductsContainer.Locked
 			Get
 				Dim l As Boolean = True
 				' Or and And do not short-circuit, so both library checks always run. The panel is

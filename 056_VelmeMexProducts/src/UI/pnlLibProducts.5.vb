@@ -147,7 +147,7 @@ Namespace UI
                 ' Only these properties redraw the sketch; a new property that changes the drawing
                 ' must be added here, in lower case.
                 Case "supplyheaderposition", "shutoffvalveshandwheelcolor", "balancingvalvescupcolor", "material", "shutoffvalves", "airventvalves", "has_flow_meters", "primaryportposition", "secondaryportdirection", "fcutype", "airintake", "airoutlet", "plenumspigotdiameter", "plenuminletheight", "plenuminletcolor", "spigotinletcolor", "plenumoutletheight", "plenumoutletcolor", "spigotoutletcolor", "borderwidth", "bladespitch", "diffusertype", "hasplenumbox", "plenumcolor", "bladecolor", "framecolor", "dumpercolor", "spigotcolor"
-                    Me.ActiveModelMainPanel.UpdateSketch(Me.vd, True, Me._RenderMode, False, FloorLanguage.English)
+                    Me.ActiveModelMainPanel.UpdateSketch(Me.vd, True, Me._RenderMode, False, 6)
             End Select
             ' Any property in the cat_specific category also refreshes the model-specific panel,
             ' if one is shown.

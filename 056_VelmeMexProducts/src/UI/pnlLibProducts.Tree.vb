@@ -163,7 +163,7 @@ Namespace UI
         ''' <summary>
         ''' Saves the library of the selected node, if the user may change it.
         ''' </summary>
-        Private Sub SaveChanges()
+        Friend Sub SaveChanges()
             Dim [lib] As ProductsLibrary = GetNodeLibrary(MyTree.SelectedNode)
             If [lib] Is Nothing Then Exit Sub
             If NodeLocked(MyTree.SelectedNode) Then Exit Sub
@@ -303,7 +303,7 @@ Namespace UI
             EnableDisableTools()
         End Sub
 
-        Private Sub _xurls_ChangedData(ByVal sender As XControl, ByVal cmd As Command) Handles _xurls.ChangedData
+        Private Sub _xurls_ChangedData(ByVal sender As Object, ByVal cmd As Command) Handles _xurls.ChangedData
             RaiseEvent DataChanged(cmd, Me)
         End Sub
 

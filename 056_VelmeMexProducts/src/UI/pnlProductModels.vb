@@ -23,7 +23,7 @@ Namespace UI
 ''' commands, so that listeners can record them.
 ''' </summary>
 Public Class pnlProductModels
-    Implements IModelMainPanel, IRaisesGenericEvent, IReceivesActions, ILocalizable
+    Implements IModelMainPanel, IRaisesGenericEvent, IReceivesActions, WindowsForms.ILocalizable
 
     Public Property pnlProducts As IProductsContainer
 
@@ -33,7 +33,7 @@ Public Class pnlProductModels
     Public Event DataChanged(ByVal cmd As Command, ByVal sender As Object) Implements Undo.IDataChanger.DataChanged
 
     Public Event GenericEvent(sender As Object, evt As String, ByRef Data As Object) Implements IRaisesGenericEvent.GenericEvent
-    Public Event AfterModelSelected As IModelMainPanel.AfterModelSelectedEventHandler
+    Public Event AfterModelSelected As IModelMainPanel.AfterModelSelectedEventHandler Implements IModelMainPanel.AfterModelSelected
 
     '<this code is changed 28.02.2006>
     Public Sub New(ByVal parent As IProductsContainer)
@@ -76,7 +76,7 @@ Public Class pnlProductModels
         End Get
     End Property
 
-    Public Property ActiveModel() As Model
+    Public Property ActiveModel() As Model Implements IModelMainPanel.ActiveModel
         Get
             ' Group-by rows are not data rows, so activating one yields Nothing instead of failing
             ' the cast.
@@ -185,7 +185,7 @@ Public Class pnlProductModels
     End Sub
 
 
-    Public Sub Localize(ByVal Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(ByVal Language As String) Implements WindowsForms.ILocalizable.Localize
         UnitsFunctions.ChangeUnitLabelsToProjectUnits(Me.pnlProducts.Units, Me)
         Me._xControls.CurrentUnits = Me.pnlProducts.Units.GetUnitDescriptions(False)
         Me._xControls.Localize(Language)
@@ -193,7 +193,7 @@ Public Class pnlProductModels
         Me._xModels.Localize(Language, True)
     End Sub
 
-    Public ReadOnly Property ResxFiles() As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles() As List(Of String) Implements WindowsForms.ILocalizable.ResxFiles
         Get
             Return Localization.ResourceFiles.GetResxFiles(Me.Name)
         End Get
@@ -209,7 +209,7 @@ Public Class pnlProductModels
 
         ' Or evaluates both sides, so CanEdit is always read. Manufacturer libraries allow editing
         ' even when CanEdit is False.
-        If (Me.ActiveLibrary IsNot Nothing AndAlso Me.ActiveLibrary.Type = eDatabaseType.Manufacturer) Or Me.pnlProducts.CanEdit Then
+        If (Me.ActiveLibrary IsNot Nothing AndAlso Me.ActiveLibrary.Type = LibraryType.Manufacturer) Or Me.pnlProducts.CanEdit Then
 
             Me.cmnuCutModels.Enabled = True
             Me.cmnuCopyModels.Enabled = True

@@ -24,6 +24,11 @@ namespace VelmeMex.TSystem.Collections
     }
 
     /// <summary>
+    /// The items in reverse order, as a new list: {a, b, c} gives {c, b, a}.
+    /// </summary>
+    public static List<T> Invert<T>(IEnumerable<T> items) => items == null ? new List<T>() : items.Reverse().ToList();
+
+    /// <summary>
     /// Every way of picking one item from each list, in list order; the count is the product of
     /// the list sizes, and an empty list gives no combination.
     /// </summary>

@@ -177,7 +177,7 @@ Public Class UrlEditor
 
         ComboBoxKind.Items.Clear()
         ComboBoxKind.Items.Add(New XComboItem(_Controls.GetString("Article"), Url.Kinds.Article))
-        ComboBoxKind.Items.Add(New XComboItem(_Controls.GetString("Catalog"), Url.Kinds.Catalogue))
+        ComboBoxKind.Items.Add(New XComboItem(_Controls.GetString("Catalog"), Url.Kinds.Catalog))
         ComboBoxKind.Items.Add(New XComboItem(_Controls.GetString("Html"), Url.Kinds.Html))
         ComboBoxKind.Items.Add(New XComboItem(_Controls.GetString("Video"), Url.Kinds.Video))
         ComboBoxKind.Items.Add(New XComboItem(_Controls.GetString("Pamphlet"), Url.Kinds.Pamphlet))
@@ -229,7 +229,7 @@ Public Class UrlEditor
     End Sub
 
     Private Sub ButtonPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonPaste.Click
-        Dim Img As Image = Util.ClipboardGetImage()
+        Dim Img As Image = VelmeMex.WindowsForms.Util.ClipboardGetImage()
         If Img IsNot Nothing Then
             Img = Imaging.Utils.Resize(Img, 200, 300, True)
             PictureThumb.Image = Img

@@ -19,7 +19,7 @@ Public Class UrlList
         Fonts.SetFont(Me, True)
         Dim [Mode] As Grids.GridMode = Grids.GridMode.Normal
         If (CanEdit) Then [Mode] = Grids.GridMode.Edit
-        _xUrls = New XGrid(GridUrls, [Mode], _Language, _Controls.Translations, Me.Name, {"UNBOUND_Go", "Target", "Language", "Company", "Kind"}, XGrid.GridKind.WithOpenEditWindow)
+        _xUrls = New XGrid(GridUrls, [Mode], Nothing, _Language, _Controls.Translations, Me.Name, {"UNBOUND_Go", "Target", "Language", "Company", "Kind"}, 1)
         _xUrls.SetInitiateGridMethod(AddressOf InitiateGridUrls)
         ' Binds an empty list, so _LastSource and the grid hold a list even when no Source is
         ' given.
@@ -242,8 +242,8 @@ Public Class UrlList
     Private Sub ToolStripMenuItemAdd_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemAdd.Click
         Dim fr As New UrlEditor(_Language, New Url)
         If (fr.ShowDialog = Windows.Forms.DialogResult.OK) Then
-            Dim NewItem As Url = fr.Item(True)
-            Dim cmd As New Command(UndoableChange.AddToList(NewItem, _LastSource))
+            Dim NewItem As Url = fr.Url(True)
+            Dim cmd As New Command(UndoableChange.AddToList(NewItem, CType(_LastSource, IList)))
             RaiseEvent ChangedData(Me, cmd)
             UpdateSourceData()
         End If

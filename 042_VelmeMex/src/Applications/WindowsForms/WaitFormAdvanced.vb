@@ -98,7 +98,7 @@ Public Class WaitFormAdvanced
         ' Repaint and pump messages so the window updates and Cancel can be clicked while the
         ' caller keeps the UI thread busy. Handlers may run re-entrantly here.
         Refresh()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
 
@@ -115,7 +115,7 @@ Public Class WaitFormAdvanced
         _prgPartial.Value = nPartialGaugePercent
         _prgPartial.Visible = True
         Refresh()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -123,7 +123,7 @@ Public Class WaitFormAdvanced
         file = "wait" & _WaitNo & ".png"
         pic.Image = Utils.GetImage(file)
         pic.Refresh()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         _WaitNo += 1
         ' Frames cycle wait1.png to wait12.png; 13 wraps back to 1.
         If _WaitNo = 13 Then _WaitNo = 1
@@ -131,7 +131,7 @@ Public Class WaitFormAdvanced
     Private Sub WaitForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Shows and paints the form at once, before the caller starts its work.
         Me.Show()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

@@ -98,9 +98,9 @@ Public Class frmProjectConversionWizard
             Dim myList As New ImageList
             myList.ColorDepth = ColorDepth.Depth32Bit
             With myList
-                .Images.Add("House", Utils.GetImage("Common\house.png"))
-                .Images.Add("HouseFinished", Utils.GetImage("Common\house_finished.png"))
-                .Images.Add("Folder", Utils.GetImage("Common\folder_16.png"))
+                .Images.Add("House", Imaging.Utils.GetImage("Common\house.png"))
+                .Images.Add("HouseFinished", Imaging.Utils.GetImage("Common\house_finished.png"))
+                .Images.Add("Folder", Imaging.Utils.GetImage("Common\folder_16.png"))
             End With
             Me.MyTree.Nodes.Clear()
             Me.MyTree.ImageList = myList

@@ -24,7 +24,7 @@ Public Class frmWelcomeScreen
 
         Me.applicationLabel = applicationLabel
         _Strings = New LocalizedStrings("Welcome\frmWelcomeScreen_" & language)
-        Localization.UIFunctions.Localize(Me, _Strings, False)
+        Localization.WindowsForms.Util.Localize(Me, _Strings, False)
 
         VelmeMex.WindowsForms.Fonts.SetFont(Me, True)
 

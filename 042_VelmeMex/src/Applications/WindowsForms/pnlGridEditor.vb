@@ -29,17 +29,17 @@ Public Class pnlGridEditor
         Me.Translations = New Dictionary(Of String, Dictionary(Of String, String))
         ' The one translation table passed in is registered only under the current language,
         ' lower-cased.
-        Me.Translations.Add(VelmeMex.Localization.WindowsForms.Application.Current.Language.ToLowerInvariant, Translations)
+        Me.Translations.Add(VelmeMex.Applications.Application.Current.Language.ToLowerInvariant, Translations)
         Me.DataSource = dataSource
         Me.InitiateGrid()
     End Sub
 
     Private Sub InitiateGrid()
-        Me.xGrid = New VelmeMex.WindowsForms.XGrid(Grid, Me.GridMode, VelmeMex.Localization.WindowsForms.Application.Current.Language, Me.Translations, Me.Name, Me.VisibleColumns, 1)
+        Me.xGrid = New VelmeMex.WindowsForms.XGrid(Grid, Me.GridMode, VelmeMex.Applications.Application.Current.Language, Me.Translations, Me.Name, Me.VisibleColumns, 1)
         ' Bound before localizing and sizing, so those steps act on the columns the data source
         ' produces.
         Me.xGrid.Datasource = Me.DataSource
-        Me.xGrid.Localize(VelmeMex.Localization.WindowsForms.Application.Current.Language, True)
+        Me.xGrid.Localize(VelmeMex.Applications.Application.Current.Language, True)
         With Grid.DisplayLayout
             .Bands(0).ColHeaderLines = 2
             .Bands(0).Override.HeaderClickAction = Infragistics.Win.UltraWinGrid.HeaderClickAction.Select

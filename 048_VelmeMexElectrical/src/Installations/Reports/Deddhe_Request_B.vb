@@ -16,7 +16,7 @@ Namespace Installations.Reports
 
         Public Property FormData As FormData Implements IReportWithFormData.FormData
 
-        Public Property Title As String = "Αίτηση ηλεκτροδότησης (Τύπου B')" Implements IReport.Title
+        Public Property Title As String = "Αίτηση ηλεκτροδότησης (Τύπου B')" Implements IReportWithFormData.Title
 
         Public ReadOnly Property ReportKey As String Implements IReportWithFormData.ReportKey
             Get
@@ -188,7 +188,7 @@ Namespace Installations.Reports
         ''' property/load and equipment tables. Page 2 holds the notes and the consent line. Every
         ''' printed value is read from FormData, not from the project.
         ''' </summary>
-        Function GetDocument(Restrictions As Restrictions) As Document Implements IReport.GetDocument
+        Function GetDocument(Restrictions As Restrictions) As Document Implements IReportWithFormData.GetDocument
 
             Dim Doc As New Document(Title)
             ' The license restrictions decide whether the document may be printed and whether it

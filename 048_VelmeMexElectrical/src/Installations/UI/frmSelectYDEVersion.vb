@@ -1,4 +1,4 @@
-Imports VelmeMex.Electrical.YDE
+Imports VelmeMex.Electrical.Installations.YDE
 
 Namespace Installations.UI
 Public Class frmSelectYDEVersion

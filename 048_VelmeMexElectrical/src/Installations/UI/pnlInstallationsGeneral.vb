@@ -46,7 +46,7 @@ Public Class pnlInstallationsGeneral
     Private WithEvents _pnlConsumer As pnlInstallationsConsumer
     Private WithEvents _pnlHandover As pnlInstallationsHandover
     Private WithEvents _pnlProtocol As pnlInstallationsProtocol
-    Private WithEvents _pnlYDKE As pnlInstallationsYDKE
+    Private WithEvents _pnlYDKE As pnlInstallationsYDKETables
     Private WithEvents _pnlEditPrintSettings As pnlEditSettings
     Private WithEvents _pnlElectricalCable As pnlElectricalCable
     Private WithEvents _pnlElectricalSolar As pnlElectricalSolar
@@ -168,7 +168,7 @@ Public Class pnlInstallationsGeneral
         _pnlProtocol = New pnlInstallationsProtocol(_Project)
         _pnlHandover = New pnlInstallationsHandover(_Project)
 
-        _pnlYDKE = New pnlInstallationsYDKE(_Project)
+        _pnlYDKE = New pnlInstallationsYDKETables(_Project)
 
         _pnlElectricalCable = New pnlElectricalCable(_Project)
         _pnlElectricalSolar = New pnlElectricalSolar(_Project)

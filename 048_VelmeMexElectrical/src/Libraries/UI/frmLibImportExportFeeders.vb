@@ -31,14 +31,14 @@ Public Class frmLibImportExportFeeders
         VelmeMex.Applications.WindowsForms.VdInit.SetGlobalProperties(VD)
     End Sub
 
-    Public ReadOnly Property SelectedFeeders As List(Of Electrical.Feeder)
+    Public ReadOnly Property SelectedFeeders As List(Of Libraries.Feeder)
         Get
-            Dim lstFeeders As New List(Of Electrical.Feeder)
+            Dim lstFeeders As New List(Of Libraries.Feeder)
             For Each Node As TreeNode In VelmeMex.WindowsForms.Treeview.GetAllCheckedNodes(MyTree)
                 ' Root, voltage and category folders can be checked too. Only nodes tagged with a
                 ' Feeder are returned, so folders never reach the caller.
-                If Node.Tag IsNot Nothing AndAlso TypeOf Node.Tag Is Electrical.Feeder Then
-                    lstFeeders.Add(DirectCast(Node.Tag, Electrical.Feeder))
+                If Node.Tag IsNot Nothing AndAlso TypeOf Node.Tag Is Libraries.Feeder Then
+                    lstFeeders.Add(DirectCast(Node.Tag, Libraries.Feeder))
                 End If
             Next
             Return lstFeeders

@@ -66,7 +66,7 @@ Public Class frmSelectPPCSupply
 #End Region
 
 #Region "Functions"
-    Public ReadOnly Property SelectedSupply() As VelmeMex.Electrical.PPCSupply
+    Public ReadOnly Property SelectedSupply() As Libraries.PPCSupply
         Get
             ' Returns the supply behind the active row. AfterRowActivate moves activation off a
             ' group-by row onto its first child whenever that group has one.

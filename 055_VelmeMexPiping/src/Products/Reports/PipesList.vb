@@ -17,7 +17,7 @@ Namespace Products.Reports
 
 #Region "Fields"
 		Private ReadOnly _Strings As LocalizedStrings
-		Private ReadOnly _Doc As Document
+		Private ReadOnly _Doc As Documents.Document
 		Private ReadOnly _ProjectName As String = ""
 		Private ReadOnly _OfficeName As String = ""
 		Private ReadOnly _Logo As Image = Nothing
@@ -30,7 +30,7 @@ Namespace Products.Reports
 		''' <summary>
 		''' Define Report
 		''' </summary>
-		Public Sub New(ByVal document As Document, families As IList(Of ModelTable), Optional OfficeName As String = "", Optional ProjectName As String = "", Optional Logo As Image = Nothing, Optional FooterDate As String = "")
+		Public Sub New(ByVal document As Documents.Document, families As IList(Of ModelTable), Optional OfficeName As String = "", Optional ProjectName As String = "", Optional Logo As Image = Nothing, Optional FooterDate As String = "")
 			MyBase.New("", PageOrientations.Portrait, PaperSizes.A3, -1)
 
 			' The resource name comes from the runtime type name and the language, e.g.
@@ -111,7 +111,7 @@ Namespace Products.Reports
 		''' Gets the table for the given family.
 		''' </summary>
 		''' <param name="f">The family.</param>
-		Private Function GetHeaderTable(ByVal f As PipeTable) As Table
+		Private Function GetHeaderTable(ByVal f As PipeTable) As Documents.Table
 			' Each row is a label cell followed by a value cell. Cells must be added in pairs to
 			' keep the two columns aligned.
 			Dim table As New Table(PageNetWidth, New Single() {25, 75})
@@ -206,7 +206,7 @@ Namespace Products.Reports
 		''' Gets the table with the indicative photo of the given family.
 		''' </summary>
 		''' <param name="family">The family.</param>
-		Private Function GetIndicativePhotoTable(ByVal family As PipeTable) As Table
+		Private Function GetIndicativePhotoTable(ByVal family As PipeTable) As Documents.Table
 			Dim t As New Table(PageNetWidth, New Single() {100})
 			With t
 				.KeepTogether = True
@@ -226,7 +226,7 @@ Namespace Products.Reports
 		''' Gets the table with the dimension drawing of the given family.
 		''' </summary>
 		''' <param name="f">The family.</param>
-		Private Function GetDimensionDrawingTable(ByVal f As PipeTable) As Table
+		Private Function GetDimensionDrawingTable(ByVal f As PipeTable) As Documents.Table
 			Dim t As New Table(PageNetWidth, New Single() {100})
 			With t
 				.KeepTogether = True
@@ -243,7 +243,7 @@ Namespace Products.Reports
 		''' Gets the table with the models of the given family.
 		''' </summary>
 		''' <param name="f">The family.</param>
-		Private Function GetModelsTable(ByVal f As PipeTable) As Table
+		Private Function GetModelsTable(ByVal f As PipeTable) As Documents.Table
 			' The ten widths sum to 100. Every AddCells row must supply exactly ten entries.
 			Dim table As New Table(PageNetWidth, New Single() {4, 30, 15, 9, 9, 9, 6, 6, 6, 6})
 

@@ -12,7 +12,7 @@ Imports VectorDraw.Render
 Imports VelmeMex.Geometry
 Imports VelmeMex.Drawings.Layers
 Imports VelmeMex.Drawings
-Imports VelmeMex.Piping.PipeAccessoryTable
+Imports VelmeMex.Piping.Products.PipeAccessoryTable
 Imports VelmeMex.QuantityEstimation
 Imports VelmeMex.Piping.Products.Estimation
 Imports VelmeMex.Products.Sketches
@@ -34,7 +34,7 @@ Namespace Products.Sketches
         ''' plain outline lowered by L8; otherwise thread points are inserted along the threaded
         ''' runs.
         ''' </summary>
-        Public Shared Function SpareParts_BallValve_MaleFemale_NonSymetricalBody(doc As vdDocument, Port1 As VelmeMex.Piping.ModelConnection, Port2 As VelmeMex.Piping.ModelConnection, handlecolor As ColorOfHandle, OperationHandle As OperationHandleShape, L0 As Double, L1 As Double, L2 As Double, L3 As Double, L4 As Double, L5 As Double, L6 As Double, L7 As Double, L8 As Double, L9 As Double, L10 As Double, L11 As Double, L12 As Double, L13 As Double, L14 As Double, Resolution As Integer, pColor As System.Drawing.Color, lAssemblyView As Boolean) As List(Of vdFigure)
+        Public Shared Function SpareParts_BallValve_MaleFemale_NonSymetricalBody(doc As vdDocument, Port1 As VelmeMex.Piping.Products.ModelConnection, Port2 As VelmeMex.Piping.Products.ModelConnection, handlecolor As ColorOfHandle, OperationHandle As OperationHandleShape, L0 As Double, L1 As Double, L2 As Double, L3 As Double, L4 As Double, L5 As Double, L6 As Double, L7 As Double, L8 As Double, L9 As Double, L10 As Double, L11 As Double, L12 As Double, L13 As Double, L14 As Double, Resolution As Integer, pColor As System.Drawing.Color, lAssemblyView As Boolean) As List(Of vdFigure)
             Dim listFigures As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Dim ThreadPitch1 As Double
             Dim ThreadDepth1 As Double
@@ -386,7 +386,7 @@ Namespace Products.Sketches
         ''' either a thermostatic head or a hand wheel. With lAssemblyView the body is a plain
         ''' outline without thread points.
         ''' </summary>
-        Public Shared Function SpareParts_RadiatorValve_Straight_FemaleMale(doc As vdDocument, Port1 As VelmeMex.Piping.ModelConnection, Port2 As VelmeMex.Piping.ModelConnection, handlecolor As ColorOfHandle, OperationHandle As OperationHandleShape, L0 As Double, L1 As Double, L2 As Double, L3 As Double, L4 As Double, L5 As Double, L6 As Double, L7 As Double, L8 As Double, L9 As Double, L10 As Double, L11 As Double, L12 As Double, L13 As Double, L14 As Double, Resolution As Integer, pColor As System.Drawing.Color, lAssemblyView As Boolean, Optional AddThermostaticHead As Boolean = False) As List(Of vdFigure)
+        Public Shared Function SpareParts_RadiatorValve_Straight_FemaleMale(doc As vdDocument, Port1 As VelmeMex.Piping.Products.ModelConnection, Port2 As VelmeMex.Piping.Products.ModelConnection, handlecolor As ColorOfHandle, OperationHandle As OperationHandleShape, L0 As Double, L1 As Double, L2 As Double, L3 As Double, L4 As Double, L5 As Double, L6 As Double, L7 As Double, L8 As Double, L9 As Double, L10 As Double, L11 As Double, L12 As Double, L13 As Double, L14 As Double, Resolution As Integer, pColor As System.Drawing.Color, lAssemblyView As Boolean, Optional AddThermostaticHead As Boolean = False) As List(Of vdFigure)
             Dim listFigures As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim ThreadPitch1 As Double
@@ -550,7 +550,7 @@ Namespace Products.Sketches
         ''' Builds the angled radiator valve: a revolved body with one hex nut, a second revolved
         ''' piece at right angles with its own nut, and either a thermostatic head or a hand wheel.
         ''' </summary>
-        Public Shared Function SpareParts_RadiatorValve_Angle_MaleMale(doc As vdDocument, Port1 As VelmeMex.Piping.ModelConnection, Port2 As VelmeMex.Piping.ModelConnection, handlecolor As ColorOfHandle, OperationHandle As OperationHandleShape, L0 As Double, L1 As Double, L2 As Double, L3 As Double, L4 As Double, L5 As Double, L6 As Double, L7 As Double, L8 As Double, L9 As Double, L10 As Double, L11 As Double, L12 As Double, L13 As Double, L14 As Double, Resolution As Integer, pColor As System.Drawing.Color, lAssemblyView As Boolean, Optional AddThermostaticHead As Boolean = False) As List(Of vdFigure)
+        Public Shared Function SpareParts_RadiatorValve_Angle_MaleMale(doc As vdDocument, Port1 As VelmeMex.Piping.Products.ModelConnection, Port2 As VelmeMex.Piping.Products.ModelConnection, handlecolor As ColorOfHandle, OperationHandle As OperationHandleShape, L0 As Double, L1 As Double, L2 As Double, L3 As Double, L4 As Double, L5 As Double, L6 As Double, L7 As Double, L8 As Double, L9 As Double, L10 As Double, L11 As Double, L12 As Double, L13 As Double, L14 As Double, Resolution As Integer, pColor As System.Drawing.Color, lAssemblyView As Boolean, Optional AddThermostaticHead As Boolean = False) As List(Of vdFigure)
             Dim listFigures As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim ThreadPitch1 As Double

@@ -18,7 +18,7 @@ Imports VelmeMex.Geometry
 
 Namespace Products.UI
 Public Class pnlPortEditor
-    Implements IDataChanger, ILocalizable, IHasToolSet, IReceivesActions
+    Implements IDataChanger, VelmeMex.WindowsForms.ILocalizable, IHasToolSet, IReceivesActions
 
     Public Event DataChanged(newData As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
     Public Event DeleteRibbonGroupTools(sender As Object, e As WindowsForms.Toolsets.DeleteRibbonGroupToolsEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
@@ -216,7 +216,7 @@ Public Class pnlPortEditor
     ''' Resx Files used by this control to localise used strings. <para/>
     ''' </summary>
     ''' <returns>Returns a list of required resx file names. Default is the Resourence of the control itself, which should be the Case always!</returns>
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Me.Name)
         End Get

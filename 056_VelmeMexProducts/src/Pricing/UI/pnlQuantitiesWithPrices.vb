@@ -132,7 +132,7 @@ Public Class pnlQuantitiesWithPrices
     ''' Sets the datasource for the grid. If Brief is True, this is the BOQ, otherwise it is LOM
     ''' </summary>
     Private Sub SetItemsDatasource()
-        Dim lst As ExtendedList(Of [Item])
+        Dim lst As ExtendedList(Of QuantityEstimation.Item)
         ' _IsBrief starts as True, so the bill of quantities is shown until ViewLOM is chosen.
         If _IsBrief Then
             lst = _Project.GetMaterialSurveyor.GetBOQ

@@ -11,7 +11,7 @@ Namespace Pricing.UI
 Public Class pnlSuppliers
     Implements IDataChanger
     Implements IHasToolSet
-    Implements ILocalizable
+    Implements WindowsForms.ILocalizable
     Implements IRaisesGenericEvent
     Implements IReceivesActions
 
@@ -209,11 +209,11 @@ Public Class pnlSuppliers
 
 #Region "Localization"
     Private WithEvents _Controls As XControlList
-    Public Sub Localize(Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements WindowsForms.ILocalizable.Localize
         ' The Language argument is ignored; the application's current language is used.
         _Controls.Localize(Applications.Application.Current.Language)
     End Sub
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements WindowsForms.ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles("products\" & Name)
         End Get

@@ -15,7 +15,7 @@ Public Class frmGetPageRange
         InitializeComponent()
 
         _Strings = New LocalizedStrings("Printing\frmGetPageRange_" & Language)
-        UIFunctions.Localize(Me, _Strings, False)
+        Localization.WindowsForms.Util.Localize(Me, _Strings, False)
         Me.Text = Title
         For i As Integer = 1 To PageCount
             ComboFrom.Items.Add(i)

@@ -37,7 +37,7 @@ Public Class frmPrintPreview
         ButtonOnlySaveSettings.Visible = ButtonOnlySaveSettingsVisible
         Dim loc As LocalizedStrings
         loc = New LocalizedStrings("Printing\frmPrintPreview_" & Application.Current.Language)
-        Util.Localize(Me, loc, False)
+        Localization.WindowsForms.Util.Localize(Me, loc, False)
 
         ' A zero scale becomes 0.02 before the panel is built, so the panel never receives zero.
         If _PrintSettings.Scale = 0 Then _PrintSettings.Scale = 0.02

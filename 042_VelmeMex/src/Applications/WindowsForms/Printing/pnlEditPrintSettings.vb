@@ -105,9 +105,9 @@ Public Class pnlEditPrintSettings
             _AttributeValues = attributeValues
         End If
         _d = d
-        _Strings = New LocalizedStrings("Printing\pnlEditPrintSettings_" + VelmeMex.Application.Current.Language)
+        _Strings = New LocalizedStrings("Printing\pnlEditPrintSettings_" + VelmeMex.Applications.Application.Current.Language)
         _EmbeddedFormFiles = EmbeddedFormFiles
-        Util.Localize(Me, _Strings, False)
+        Localization.WindowsForms.Util.Localize(Me, _Strings, False)
         ' When editing is disabled, the scale controls are hidden whatever
         ' scaleNumericUpDownVisible says.
         nmScale.Visible = If(Not canEditScalesAndPositions, False, scaleNumericUpDownVisible)
@@ -262,7 +262,7 @@ Public Class pnlEditPrintSettings
         ' "None" must stay at index 0 and "Other" last. SetComboFormSelectedItem falls back to
         ' index 0, and browsed files are inserted just before the last item.
         ComboForm.Items.Add(New FormFile(FormFile.FormTypes.None, _Strings.LocalizedString("None"), Nothing))
-        Dim dirInfo As New DirectoryInfo(VelmeMex.Application.Current.Folders.StartupPath("drawingforms"))
+        Dim dirInfo As New DirectoryInfo(VelmeMex.Applications.Application.Current.Folders.StartupPath("drawingforms"))
         For Each fl As FileInfo In dirInfo.GetFiles
             ComboForm.Items.Add(New FormFile(FormFile.FormTypes.Standard, fl.Name, Nothing))
         Next
@@ -622,7 +622,7 @@ Public Class pnlEditPrintSettings
             Case FormTypes.None
                 _FormInsert = Nothing
             Case FormTypes.Standard
-                Dim fn = VelmeMex.Application.Current.Folders.StartupPath("drawingforms", f.FilePath)
+                Dim fn = VelmeMex.Applications.Application.Current.Folders.StartupPath("drawingforms", f.FilePath)
                 _FormInsert = vdUtil.Blocks.AddBlockFromFileAndInsert(vd.BaseControl.ActiveDocument, fn, New gPoint(0, 0), 0, 1, Nothing, "", AttributeValuesPlusScale, True)
             Case FormTypes.Browsed
                 _FormInsert = vdUtil.Blocks.AddBlockFromFileAndInsert(vd.BaseControl.ActiveDocument, f.FilePath, New gPoint(0, 0), 0, 1, Nothing, "", AttributeValuesPlusScale, True)

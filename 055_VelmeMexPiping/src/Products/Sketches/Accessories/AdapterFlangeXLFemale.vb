@@ -20,7 +20,7 @@ Namespace Products.Sketches.Accessories
         End Sub
 
 
-        Public Overrides Function GetAccessoryModel3DFigures(ByVal doc As vdDocument, ByVal RenderMode As VelmeMex.Drawings.ViewTypes3D, ByVal myColor As System.Drawing.Color, ByVal lAssemblyView As Boolean, ByVal curveResolution As Integer, Optional ByVal extraData As VelmeMex.Products.ModelerExtraData = Nothing) As System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Public Overrides Function GetAccessoryModel3DFigures(ByVal doc As vdDocument, ByVal RenderMode As VelmeMex.Drawings.ViewTypes3D, ByVal myColor As System.Drawing.Color, ByVal lAssemblyView As Boolean, ByVal curveResolution As Integer, Optional ByVal extraData As ModelerExtraData = Nothing) As System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim Beads As New Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 

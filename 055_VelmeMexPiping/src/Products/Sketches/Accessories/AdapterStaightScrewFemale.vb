@@ -49,7 +49,7 @@ Namespace Products.Sketches.Accessories
 			Return myGraphics
 		End Function
 
-		Default Private ReadOnly Property AdapterStraightScrewFeMale_PP_R_OD(doc As vdDocument, myColor As Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of vdPrimary)
+		Default Friend ReadOnly Property AdapterStraightScrewFeMale_PP_R_OD(doc As vdDocument, myColor As Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of vdPrimary)
 			Get
 				Dim myGraphics As New List(Of vdPrimary)
 

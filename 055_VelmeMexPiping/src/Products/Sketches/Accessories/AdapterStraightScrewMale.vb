@@ -38,7 +38,7 @@ Inherits InformationModeler
         Return Figures
     End Function
 
-    Private Default ReadOnly Property AdapterStraightScrewMale_PP_R_OD(ByVal doc As VectorDraw.Professional.vdObjects.vdDocument, ByVal MyColor As System.Drawing.Color, ByVal lAssemblyView As Boolean, ByVal CurveResolution As Integer) As System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+    Friend Default ReadOnly Property AdapterStraightScrewMale_PP_R_OD(ByVal doc As VectorDraw.Professional.vdObjects.vdDocument, ByVal MyColor As System.Drawing.Color, ByVal lAssemblyView As Boolean, ByVal CurveResolution As Integer) As System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         Get
             Dim Figures As New System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 

@@ -22,7 +22,7 @@ Namespace Products.Sketches.Accessories
 ''' origin on X, facing +Y and -Y. Port2 sits at (0, L1, L2) facing +Z.
 ''' </summary>
 Public Class AdapterUShapeScrewFemale
-    Inherits Products.InformationModeler
+    Inherits InformationModeler
 
     Public Sub New(Model As PipeAccessoryModel)
         MyBase.New(Model)
@@ -31,7 +31,7 @@ Public Class AdapterUShapeScrewFemale
 
     Public Overrides Function GetAccessoryModel3DFigures(doc As vdDocument, renderMode As ViewTypes3D, myColor As Color, lAssemblyView As Boolean,
                                                          resolution As Integer,
-                                                         Optional ByVal extraData As Interfaces.ModelerExtraData = Nothing) As List(Of vdFigure)
+                                                         Optional ByVal extraData As ModelerExtraData = Nothing) As List(Of vdFigure)
 
         Dim figures As New List(Of vdFigure)
         ' A zero L1 yields no figures at all, in both the line view and the 3D view.
@@ -253,7 +253,7 @@ Public Class AdapterUShapeScrewFemale
         End Get
     End Property
 
-    Public Overrides Function GetConnectionPorts(Optional ByVal extraData As Interfaces.ModelerExtraData = Nothing) As ExtendedList(Of ConnectionPort)
+    Public Overrides Function GetConnectionPorts(Optional ByVal extraData As ModelerExtraData = Nothing) As ExtendedList(Of ConnectionPort)
         Dim ports As New ExtendedList(Of ConnectionPort)
         ports.Add(ConnectionPort1)
         ports.Add(ConnectionPort2)
@@ -263,7 +263,7 @@ Public Class AdapterUShapeScrewFemale
 
     Public Overrides Function GetConnectionPort(ByVal flow As ModelConnection.Directions,
                                                 Optional ByVal forElement As PortConnectionElement = PortConnectionElement.Pipe,
-                                                Optional ByVal extraData As Interfaces.ModelerExtraData = Nothing) As ConnectionPort
+                                                Optional ByVal extraData As ModelerExtraData = Nothing) As ConnectionPort
 
         ' Any direction other than these three returns Nothing.
         Select Case flow

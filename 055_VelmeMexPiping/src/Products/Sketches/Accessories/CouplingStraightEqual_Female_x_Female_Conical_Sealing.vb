@@ -23,7 +23,7 @@ Namespace Products.Sketches.Accessories
 ''' and optional end nuts.
 ''' </summary>
 Public Class CouplingStraightEqual_Female_x_Female_Conical_Sealing
-    Inherits Products.InformationModeler
+    Inherits InformationModeler
 
     Public Sub New(Model As PipeAccessoryModel)
         MyBase.New(Model)
@@ -31,7 +31,7 @@ Public Class CouplingStraightEqual_Female_x_Female_Conical_Sealing
 
     Public Overrides Function GetAccessoryModel3DFigures(doc As vdDocument, RenderMode As ViewTypes3D, MyColor As Color, lAssemblyView As Boolean,
                                                          CurveResolution As Integer,
-                                                         Optional ByVal extraData As Interfaces.ModelerExtraData = Nothing) As List(Of vdFigure)
+                                                         Optional ByVal extraData As ModelerExtraData = Nothing) As List(Of vdFigure)
         Dim figures As New List(Of vdFigure)
         ' A zero L0 yields no figures at all.
         If L0 = 0 Then Return figures
@@ -331,7 +331,7 @@ drawCoupling:
         End Get
     End Property
 
-    Public Overrides Function GetConnectionPorts(Optional ByVal extraData As Interfaces.ModelerExtraData = Nothing) As ExtendedList(Of ConnectionPort)
+    Public Overrides Function GetConnectionPorts(Optional ByVal extraData As ModelerExtraData = Nothing) As ExtendedList(Of ConnectionPort)
         Dim ports As New ExtendedList(Of ConnectionPort)
         ports.Add(ConnectionPort1)
         ports.Add(ConnectionPort2)
@@ -340,7 +340,7 @@ drawCoupling:
 
     Public Overrides Function GetConnectionPort(ByVal flow As ModelConnection.Directions,
                                                 Optional ByVal forElement As PortConnectionElement = PortConnectionElement.Pipe,
-                                                Optional ByVal extraData As Interfaces.ModelerExtraData = Nothing) As ConnectionPort
+                                                Optional ByVal extraData As ModelerExtraData = Nothing) As ConnectionPort
         ' Only Inlet and Outlet exist here. SecondOutlet and any other direction return Nothing.
         Select Case flow
             Case ModelConnection.Directions.Inlet

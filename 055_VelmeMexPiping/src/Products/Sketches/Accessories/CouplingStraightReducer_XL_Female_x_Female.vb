@@ -1,6 +1,6 @@
 Imports VelmeMex.Geometry
 Imports VelmeMex.Piping.Elements
-Imports VelmeMex.Piping.Products.Sketches.ModelConnection
+Imports VelmeMex.Piping.Products.ModelConnection
 Imports VectorDraw.Professional.vdObjects
 
 Namespace Products.Sketches.Accessories

@@ -5,9 +5,9 @@ Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
 Imports VelmeMex.Drawings
 Imports VelmeMex.Drawings.CommonSketches
-Imports VelmeMex.Piping.ModelConnection
+Imports VelmeMex.Piping.Products.ModelConnection
 Imports VectorDraw.Professional.Constants.VdConstLineWeight
-Imports VelmeMex.Piping.ModelConnection.Directions
+Imports VelmeMex.Piping.Products.ModelConnection.Directions
 
 Namespace Products.Sketches.Accessories
     ''' <summary>

@@ -5,7 +5,7 @@ Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
 Imports VelmeMex.Drawings
 Imports VelmeMex.Drawings.CommonSketches
-Imports VelmeMex.Piping.ModelConnection
+Imports VelmeMex.Piping.Products.ModelConnection
 
 Namespace Products.Sketches.Accessories
     ''' <summary>

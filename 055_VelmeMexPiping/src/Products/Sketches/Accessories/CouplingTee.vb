@@ -1,6 +1,6 @@
 Imports VelmeMex.Drawings.CommonSketches
 Imports VelmeMex.Geometry
-Imports VelmeMex.Piping.ModelConnection
+Imports VelmeMex.Piping.Products.ModelConnection
 Imports VelmeMex.Piping.Elements
 
 Namespace Products.Sketches.Accessories

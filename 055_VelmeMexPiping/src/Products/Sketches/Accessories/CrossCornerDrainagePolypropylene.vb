@@ -182,7 +182,7 @@ Namespace Products.Sketches.Accessories
         ''' <summary>
         ''' Only Inlet and Outlet are mapped, and any other direction returns Nothing.
         ''' </summary>
-        Public Overrides Function GetConnectionPort(flow As ModelConnection.Directions, Optional forElement As VelmeMex.Piping.Products.PortConnectionElement = PortConnectionElement.Pipe, Optional extraData As ModelerExtraData = Nothing) As ConnectionPort
+        Public Overrides Function GetConnectionPort(flow As ModelConnection.Directions, Optional forElement As PortConnectionElement = PortConnectionElement.Pipe, Optional extraData As ModelerExtraData = Nothing) As ConnectionPort
             Select Case flow
                 Case ModelConnection.Directions.Inlet
                     Return ConnectionPort1

@@ -82,7 +82,7 @@ Namespace Products.Sketches.Accessories
 
         End Function
 
-        Private Default ReadOnly Property Elbow45Deg_PEX(ByVal doc As vdDocument, ByVal myColor As Color, ByVal lAssemblyView As Boolean, ByVal curveResolution As Integer) As List(Of vdFigure)
+        Friend Default ReadOnly Property Elbow45Deg_PEX(ByVal doc As vdDocument, ByVal myColor As Color, ByVal lAssemblyView As Boolean, ByVal curveResolution As Integer) As List(Of vdFigure)
             Get
                 Dim figures As New List(Of vdFigure)
                 'first coupling

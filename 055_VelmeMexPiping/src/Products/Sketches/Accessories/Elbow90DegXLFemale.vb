@@ -3,11 +3,11 @@ Imports VelmeMex.Geometry
 Imports VectorDraw.Geometry
 
 Imports VelmeMex.Piping.Elements
-Imports VelmeMex.Piping.ModelConnection
+Imports VelmeMex.Piping.Products.ModelConnection
 Imports VelmeMex.TSystem.ComponentModel
 
-Imports VelmeMex.Piping.ModelConnection.Directions
-Imports VelmeMex.Piping.ModelConnection.PipeDNViewUnits
+Imports VelmeMex.Piping.Products.ModelConnection.Directions
+Imports VelmeMex.Piping.Products.ModelConnection.PipeDNViewUnits
 Imports VelmeMex.Piping.Products.Accessories
 Imports VelmeMex.VectorDrawExtension
 Imports VelmeMex.Drawings

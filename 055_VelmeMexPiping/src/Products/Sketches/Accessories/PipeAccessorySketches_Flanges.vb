@@ -9,7 +9,7 @@ Imports VelmeMex.Geometry
 Imports VelmeMex.Drawings
 Imports VelmeMex.Math.Util
 Imports VelmeMex.DataTypes.Connections
-Imports VelmeMex.Piping.ModelConnection
+Imports VelmeMex.Piping.Products.ModelConnection
 Imports VelmeMex.Drawings.CommonSketches
 Imports VelmeMex.Piping.Products.Sketches
 

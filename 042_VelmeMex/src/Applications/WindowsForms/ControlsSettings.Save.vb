@@ -1,0 +1,32 @@
+Namespace Applications.WindowsForms
+
+Partial Public Class ControlsSettings
+
+    ''' <summary>
+    ''' The reverse of LoadSettings: keeps the size and position of a form (when it is neither
+    ''' minimized nor maximized) and the distance of every splitter inside the control, under the
+    ''' same keys LoadSettings reads, and writes the settings file. A file that cannot be written
+    ''' is left as it was.
+    ''' </summary>
+    Public Shared Sub SaveSettings(f As Control)
+        If f Is Nothing Then Return
+        Dim settings = GetSettings()
+        If TypeOf f Is Form Then
+            Dim frm As Form = DirectCast(f, Form)
+            If frm.WindowState = FormWindowState.Normal AndAlso frm.Name <> "" Then settings.FormSettings(frm.Name) = New FormSettings(frm)
+        End If
+        Dim l As New List(Of Control)
+        Controls.GetControls(f, GetType(SplitContainer), l)
+        For Each ctrl As Control In l
+            Dim s As SplitContainer = DirectCast(ctrl, SplitContainer)
+            settings(Controls.GetControlPathKey(s)) = s.SplitterDistance
+        Next
+        Try
+            settings.Save()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+End Class
+
+End Namespace

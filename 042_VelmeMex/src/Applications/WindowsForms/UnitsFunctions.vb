@@ -1,0 +1,57 @@
+Namespace Applications.WindowsForms
+''' <summary>
+''' Screens show units in labels next to their values ("kW", "[m³/h]"...). These helpers turn such
+''' labels to the units the project uses.
+''' </summary>
+Public Module UnitsFunctions
+
+    Private _UnitCategoryByDescription As Dictionary(Of String, Integer)
+
+    ''' <summary>
+    ''' Every unit's description, plain and in brackets, with the category of the unit.
+    ''' </summary>
+    Private ReadOnly Property UnitCategoryByDescription As Dictionary(Of String, Integer)
+        Get
+            If _UnitCategoryByDescription Is Nothing Then
+                Dim map As New Dictionary(Of String, Integer)
+                For Each t In GetType(VelmeMex.Units).GetNestedTypes().Where(Function(n) n.IsEnum)
+                    For Each v In [Enum].GetValues(t)
+                        Dim unit = Convert.ToInt32(v)
+                        Dim category = VelmeMex.Units.UnitConverter.GetUnitCategory(unit)
+                        If category = -1 Then Continue For
+                        For Each inBrackets In {False, True}
+                            Dim d = VelmeMex.Units.UnitConverter.GetUnitDescription(unit, inBrackets)
+                            If Not String.IsNullOrWhiteSpace(d) AndAlso Not map.ContainsKey(d) Then map.Add(d, category)
+                        Next
+                    Next
+                Next
+                _UnitCategoryByDescription = map
+            End If
+            Return _UnitCategoryByDescription
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Each label in the container (at any depth) whose text is a unit gets the project's unit of
+    ''' the same category, keeping the brackets when it had them.
+    ''' </summary>
+    Public Sub ChangeUnitLabelsToProjectUnits(units As VelmeMex.Units, container As Control)
+        If units Is Nothing OrElse container Is Nothing Then Return
+        Dim plain = units.GetUnitDescriptions(False)
+        Dim bracketed = units.GetUnitDescriptions(True)
+        For Each c As Control In container.Controls
+            If TypeOf c Is Label Then
+                Dim text = c.Text.Trim()
+                Dim category As Integer
+                If text <> "" AndAlso UnitCategoryByDescription.TryGetValue(text, category) Then
+                    Dim inBrackets = text.StartsWith("[") OrElse text.StartsWith("(")
+                    Dim target = If(inBrackets, bracketed, plain)
+                    If target.ContainsKey(category) Then c.Text = target(category)
+                End If
+            End If
+            If c.HasChildren Then ChangeUnitLabelsToProjectUnits(units, c)
+        Next
+    End Sub
+
+End Module
+End Namespace

@@ -1,0 +1,306 @@
+Imports System.ComponentModel
+Imports VelmeMex.Undo
+Imports VelmeMex.WindowsForms
+Imports VelmeMex.Applications
+
+Namespace UI
+    ''' <summary>
+    ''' Base of the settings pages of the General tab that edit a chosen set of properties of one
+    ''' object (the electrical settings, the YDE declaration) in a property grid. Each edit is
+    ''' raised as DataChanged with an undoable change of that property, old and new value, so the
+    ''' host's undo history and its "modified" flag follow it.
+    ''' </summary>
+    Public Class pnlSettingsView
+        Inherits System.Windows.Forms.UserControl
+        Implements IDataChanger
+        Implements VelmeMex.WindowsForms.ILocalizable
+        Implements IHasHelp
+
+        Public Event DataChanged(ByVal cmd As VelmeMex.Undo.Command, ByVal obj As Object) Implements IDataChanger.DataChanged
+
+        Protected ReadOnly Grid As New PropertyGrid With {.Dock = DockStyle.Fill, .ToolbarVisible = False, .PropertySort = PropertySort.NoSort, .HelpVisible = True}
+        Private _Target As Object
+        Private _PropertyNames As String()
+
+        Public Sub New()
+            Me.Controls.Add(Grid)
+        End Sub
+
+        ''' <summary>
+        ''' Shows the named properties of target, in that order. Names the target does not have are
+        ''' skipped, so one list serves older and newer objects.
+        ''' </summary>
+        Protected Sub SetTarget(target As Object, ParamArray propertyNames As String())
+            _Target = target
+            _PropertyNames = propertyNames
+            Grid.SelectedObject = If(target Is Nothing, Nothing, New PropertySubset(target, propertyNames))
+        End Sub
+
+        Public Overridable ReadOnly Property HelpTopic As String Implements IHasHelp.HelpTopic
+            Get
+                Return ""
+            End Get
+        End Property
+
+        Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
+            Get
+                Return Localization.ResourceFiles.GetResxFiles($"Electrical\{Me.Name}")
+            End Get
+        End Property
+
+        Public Overridable Sub Localize(Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
+            Grid.Refresh()
+        End Sub
+
+        ''' <summary>Shows the current values again (after undo, redo or a change elsewhere).</summary>
+        Public Overridable Sub UpdateControls()
+            Grid.Refresh()
+        End Sub
+
+        Private Sub Grid_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs) Handles Grid.PropertyValueChanged
+            If _Target Is Nothing OrElse e.ChangedItem Is Nothing OrElse e.ChangedItem.PropertyDescriptor Is Nothing Then Return
+            Dim name As String = e.ChangedItem.PropertyDescriptor.Name
+            Dim change As New UndoableChange(_Target, name, e.ChangedItem.Value, e.OldValue, Nothing, name)
+            RaiseEvent DataChanged(New Command(change, name), Me)
+        End Sub
+
+        ''' <summary>
+        ''' The chosen public properties of an object as a property-grid source; values are read
+        ''' from and written to the object itself. A property without a setter is shown read-only.
+        ''' </summary>
+        Private Class PropertySubset
+            Implements ICustomTypeDescriptor
+            Private ReadOnly _Target As Object
+            Private ReadOnly _Properties As PropertyDescriptorCollection
+
+            Public Sub New(target As Object, names As String())
+                _Target = target
+                Dim all = TypeDescriptor.GetProperties(target)
+                Dim chosen As New List(Of PropertyDescriptor)
+                For Each n In names
+                    Dim p = all.Find(n, True)
+                    If p IsNot Nothing Then chosen.Add(New TargetProperty(p, target))
+                Next
+                _Properties = New PropertyDescriptorCollection(chosen.ToArray, True)
+            End Sub
+
+            Public Function GetAttributes() As AttributeCollection Implements ICustomTypeDescriptor.GetAttributes
+                Return AttributeCollection.Empty
+            End Function
+            Public Function GetClassName() As String Implements ICustomTypeDescriptor.GetClassName
+                Return TypeDescriptor.GetClassName(_Target)
+            End Function
+            Public Function GetComponentName() As String Implements ICustomTypeDescriptor.GetComponentName
+                Return Nothing
+            End Function
+            Public Function GetConverter() As TypeConverter Implements ICustomTypeDescriptor.GetConverter
+                Return New TypeConverter
+            End Function
+            Public Function GetDefaultEvent() As EventDescriptor Implements ICustomTypeDescriptor.GetDefaultEvent
+                Return Nothing
+            End Function
+            Public Function GetDefaultProperty() As PropertyDescriptor Implements ICustomTypeDescriptor.GetDefaultProperty
+                Return Nothing
+            End Function
+            Public Function GetEditor(editorBaseType As Type) As Object Implements ICustomTypeDescriptor.GetEditor
+                Return Nothing
+            End Function
+            Public Function GetEvents() As EventDescriptorCollection Implements ICustomTypeDescriptor.GetEvents
+                Return EventDescriptorCollection.Empty
+            End Function
+            Public Function GetEvents(attributes() As Attribute) As EventDescriptorCollection Implements ICustomTypeDescriptor.GetEvents
+                Return EventDescriptorCollection.Empty
+            End Function
+            Public Function GetProperties() As PropertyDescriptorCollection Implements ICustomTypeDescriptor.GetProperties
+                Return _Properties
+            End Function
+            Public Function GetProperties(attributes() As Attribute) As PropertyDescriptorCollection Implements ICustomTypeDescriptor.GetProperties
+                Return _Properties
+            End Function
+            Public Function GetPropertyOwner(pd As PropertyDescriptor) As Object Implements ICustomTypeDescriptor.GetPropertyOwner
+                Return _Target
+            End Function
+        End Class
+
+        ''' <summary>A property of the target, browsable whatever attributes the target class gives it.</summary>
+        Private Class TargetProperty
+            Inherits PropertyDescriptor
+            Private ReadOnly _Inner As PropertyDescriptor
+            Private ReadOnly _Target As Object
+
+            Public Sub New(inner As PropertyDescriptor, target As Object)
+                MyBase.New(inner.Name, New Attribute() {})
+                _Inner = inner
+                _Target = target
+            End Sub
+            Public Overrides ReadOnly Property ComponentType As Type
+                Get
+                    Return _Target.GetType
+                End Get
+            End Property
+            Public Overrides ReadOnly Property IsReadOnly As Boolean
+                Get
+                    Return _Inner.IsReadOnly
+                End Get
+            End Property
+            Public Overrides ReadOnly Property PropertyType As Type
+                Get
+                    Return _Inner.PropertyType
+                End Get
+            End Property
+            Public Overrides ReadOnly Property Converter As TypeConverter
+                Get
+                    Return _Inner.Converter
+                End Get
+            End Property
+            Public Overrides Function CanResetValue(component As Object) As Boolean
+                Return False
+            End Function
+            Public Overrides Function GetValue(component As Object) As Object
+                Return _Inner.GetValue(_Target)
+            End Function
+            Public Overrides Sub ResetValue(component As Object)
+            End Sub
+            Public Overrides Sub SetValue(component As Object, value As Object)
+                _Inner.SetValue(_Target, value)
+            End Sub
+            Public Overrides Function ShouldSerializeValue(component As Object) As Boolean
+                Return False
+            End Function
+        End Class
+    End Class
+
+    ''' <summary>
+    ''' The network data of the project: medium-voltage grid (voltage, short-circuit power, its
+    ''' impedance), the supply transformer, the low-voltage system (voltages, frequency) and the
+    ''' permitted total voltage drops. These feed the short-circuit and voltage-drop calculations.
+    ''' </summary>
+    Public Class pnlElectricalNetwork
+        Inherits pnlSettingsView
+
+        Private ReadOnly _Project As ElectricalProject
+
+        Public Sub New(ByVal Project As ElectricalProject)
+            MyBase.New()
+            Name = "pnlElectricalNetwork"
+            _Project = Project
+            SetTarget(_Project.ElectricalSettings,
+                      "Voltage", "MediumVoltageULL", "GridMVAmax", "GridMVAmin", "GridResistanceMax", "GridReactanceMax",
+                      "TrafoKVA", "TrafoUT", "TrafoResistance", "TrafoReactance", "TrafoParallelOperation_Check", "Ik",
+                      "LowVoltageULL", "LowVoltageULN", "Hz", "DUmaxTotal_light", "DUmaxTotal_other", "Minmm2_20kv")
+        End Sub
+
+        Public Overrides ReadOnly Property HelpTopic As String
+            Get
+                Return "project/parameters/network"
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' The photovoltaic defaults of the project: module position and array layout, spacing to
+    ''' avoid shading, the kind of installation and the net-metering package.
+    ''' </summary>
+    Public Class pnlElectricalSolar
+        Inherits pnlSettingsView
+
+        Private ReadOnly _Project As ElectricalProject
+
+        Public Sub New(ByVal Project As ElectricalProject)
+            MyBase.New()
+            Name = "pnlElectricalSolar"
+            _Project = Project
+            SetTarget(_Project.ElectricalSettings,
+                      "PhotoVoltaicInstallation", "ModulePosition", "NoOfRows", "NoOfModulesPerRow", "NoOfModulesPerPVString",
+                      "PVModulesClearance", "PVArrayCorridorWidth", "PVArrayHeightMultiplierToAvoidShading", "DistanceToAvoidShading",
+                      "PVNetMeteringPackageManufacturerName", "PVNetMeteringPackageRatedPower", "PVNetMeteringPackagePhases",
+                      "PVNetMeteringPackageNoOfPVModules", "PVNetMeteringPackageNoOfPVInverters", "PVNetMeteringPackageCatalogueNo")
+        End Sub
+
+        Public Overrides ReadOnly Property HelpTopic As String
+            Get
+                Return "project/parameters/solar"
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' The bill of quantities of the whole project (all switchgear materials and cables), as the
+    ''' ProjectBOQ report prints it: number, description, nominal value, quantity and the product
+    ''' number of the selected manufacturer. It is rebuilt on every UpdateControls.
+    ''' </summary>
+    Public Class pnlElectricalProjectBOQ
+        Inherits System.Windows.Forms.UserControl
+        Implements IHasHelp
+
+        Private ReadOnly _Project As ElectricalProject
+        Friend ReadOnly GridBOQ As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
+            .AllowUserToDeleteRows = False, .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
+
+        Public Sub New(ByVal Project As ElectricalProject)
+            Name = "pnlElectricalProjectBOQ"
+            _Project = Project
+            GridBOQ.Columns.Add("Nr", "Nr")
+            GridBOQ.Columns.Add("Description", SimpleLocalization.L("Description", "Περιγραφή"))
+            GridBOQ.Columns.Add("NominalValue", SimpleLocalization.L("Nominal value", "Ονομαστική τιμή"))
+            GridBOQ.Columns.Add("Quantity", SimpleLocalization.L("Quantity", "Ποσότητα"))
+            GridBOQ.Columns.Add("ProductNo", SimpleLocalization.L("Product no", "Κωδικός"))
+            GridBOQ.Columns(0).FillWeight = 4
+            GridBOQ.Columns(1).FillWeight = 66
+            Controls.Add(GridBOQ)
+        End Sub
+
+        Public ReadOnly Property HelpTopic As String Implements IHasHelp.HelpTopic
+            Get
+                Return "project/boq"
+            End Get
+        End Property
+
+        Public Sub UpdateControls()
+            GridBOQ.Rows.Clear()
+            Dim showProductNo As Boolean = _Project.ElectricalSettings.MaterialsManufacturer <> ProductManufacturer.NotSelected
+            Dim nr As Integer = 0
+            For Each i In _Project.BillOfQuantity
+                nr += 1
+                GridBOQ.Rows.Add(nr.ToString, i.Description, i.NominalValue, i.QuantityWithUnit, If(showProductNo, i.ManufacturerProductNo, ""))
+            Next
+        End Sub
+    End Class
+End Namespace
+
+Namespace UI
+    ''' <summary>
+    ''' The climate data of the project: its national standard, its location (weather station)
+    ''' and the climate zone the standard gives for that location, with the source of the maximum
+    ''' U-values. The second argument of the constructor allows the U-value source to be edited;
+    ''' without it the panel shows only the location data the electrical design uses (PV yield,
+    ''' ambient temperatures).
+    ''' </summary>
+    Public Class pnlProjectClimateData
+        Inherits pnlSettingsView
+
+        Private ReadOnly _Project As ElectricalProject
+
+        Public Sub New(ByVal Project As ElectricalProject, ByVal withUValues As Boolean)
+            MyBase.New()
+            Name = "pnlProjectClimateData"
+            _Project = Project
+            If withUValues Then
+                SetTarget(_Project, "NationalStandard", "Location", "ClimateZone", "MaximumUValuesSource")
+            Else
+                SetTarget(_Project, "NationalStandard", "Location", "ClimateZone")
+            End If
+        End Sub
+
+        Public Overrides ReadOnly Property HelpTopic As String
+            Get
+                Return "project/climate-data"
+            End Get
+        End Property
+
+        ''' <summary>Shows the project's data again; arg is the element that changed, if any.</summary>
+        Public Overloads Sub UpdateControls(ByVal arg As Object)
+            UpdateControls()
+        End Sub
+    End Class
+End Namespace
