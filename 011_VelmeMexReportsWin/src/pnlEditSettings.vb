@@ -121,7 +121,7 @@ Public Class pnlEditSettings
         Dim tmp As String = VelmeMex.Applications.WindowsForms.Dialogs.SelectFile(_Controls.GetString("CaptionSelectCoverLogo"), VelmeMex.Applications.Application.Current.Folders.MyDocumentsFolder, "Images|*.bmp;*.png;*.gif;*.jpg;*.jpeg", "")
         If System.IO.File.Exists(tmp) Then
             Dim img As Image = Image.FromFile(tmp)
-            img = Utils.Resize(img, 600, 600, True)
+            img = Imaging.Utils.Resize(img, 600, 600, True)
             Dim cmd As Command
             Dim changes As List(Of UndoableChange) = New List(Of UndoableChange)
             ' Both changes go into one Command, so a single undo restores the logo and its file
@@ -143,7 +143,7 @@ Public Class pnlEditSettings
     Private Sub ButtonCoverImagePaste_Click(sender As Object, e As EventArgs) Handles ButtonPasteLogoFromClipboard.Click
         Dim img As Image = VelmeMex.WindowsForms.Util.ClipboardGetImage()
         If img IsNot Nothing Then
-            img = Utils.Resize(img, 600, 600, True)
+            img = Imaging.Utils.Resize(img, 600, 600, True)
             Dim cmd As Command
             cmd = New Command(New VelmeMex.Undo.UndoableChange(_Settings, "Logo", img, _Settings.Logo, Nothing, ""), "", Nothing, Nothing)
             cmd.Execute(False)

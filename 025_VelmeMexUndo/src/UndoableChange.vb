@@ -160,6 +160,14 @@ Imports VelmeMex.TSystem.ComponentModel
     End Function
 
     ''' <summary>
+    ''' AddToList for a list typed by its items (IList(Of T)), so that such a list is taken without a
+    ''' narrowing conversion. The list object must also be an IList (List(Of T) and TList are).
+    ''' </summary>
+    Public Shared Function AddToList(Of T)(dataObject As T, List As IList(Of T), Optional XControl As IControl = Nothing, Optional description As String = "", Optional index As Integer = -1) As UndoableChange
+        Return AddToList(CObj(dataObject), DirectCast(List, IList), XControl, description, index)
+    End Function
+
+    ''' <summary>
     ''' Returns a collection of UndoableChange values representing adding the object to the list.
     ''' </summary>
     ''' <param name="list">List to which object will be added.</param>
@@ -191,6 +199,14 @@ Imports VelmeMex.TSystem.ComponentModel
         ' rather than at its former position.
         MyC._index = index
         Return MyC
+    End Function
+
+    ''' <summary>
+    ''' RemoveFromList for a list typed by its items (IList(Of T)); the list object must also be an
+    ''' IList (List(Of T) and TList are).
+    ''' </summary>
+    Public Shared Function RemoveFromList(Of T)(dataObject As T, List As IList(Of T), Optional XControl As IControl = Nothing, Optional description As String = "", Optional index As Integer = -1) As UndoableChange
+        Return RemoveFromList(CObj(dataObject), DirectCast(List, IList), XControl, description, index)
     End Function
 
     Public Shared Function RemoveFromList(list As IList, items As IEnumerable(Of Object)) As IEnumerable(Of UndoableChange)

@@ -149,6 +149,7 @@ Public Class Units
 					o.Add(101, "W")
 					o.Add(103, "Btu/h")
 					o.Add(102, "kcal/h")
+					o.Add(104, "kW/m²")
 					o.Add(706, "mmWS")
 					o.Add(701, "mWS")
 					o.Add(703, "bar")

@@ -214,7 +214,7 @@ Partial Public MustInherit Class frmProjectMain
         End If
 
         Dim args As List(Of String) = Environment.GetCommandLineArgs().ToList()
-        Dim entryAssemblyFileName As String = Reflection.Assembly.GetEntryAssembly().Location
+        Dim entryAssemblyFileName As String = System.Reflection.Assembly.GetEntryAssembly().Location
         args.Remove(entryAssemblyFileName)
 
         Return args.Where(Function(a) System.IO.File.Exists(a)).ToList()
@@ -852,14 +852,14 @@ Partial Public MustInherit Class frmProjectMain
             Case KeyCombination.Save
                 SaveProject()
             Case KeyCombination.Undo
-                If TypeOf FocusedPanel Is IOverridesUndoRedo Then
-                    CType(FocusedPanel, IOverridesUndoRedo).Undo()
+                If TypeOf FocusedPanel Is VelmeMex.WindowsForms.IOverridesUndoRedo Then
+                    CType(FocusedPanel, VelmeMex.WindowsForms.IOverridesUndoRedo).Undo()
                 Else
                     _undoController.UndoLast()
                 End If
             Case KeyCombination.Redo
-                If TypeOf FocusedPanel Is IOverridesUndoRedo Then
-                    CType(FocusedPanel, IOverridesUndoRedo).Redo()
+                If TypeOf FocusedPanel Is VelmeMex.WindowsForms.IOverridesUndoRedo Then
+                    CType(FocusedPanel, VelmeMex.WindowsForms.IOverridesUndoRedo).Redo()
                 Else
                     _undoController.RedoLast()
                 End If
@@ -1164,15 +1164,15 @@ Partial Public MustInherit Class frmProjectMain
                 Return
 
             Case "undo"
-                If TypeOf FocusedPanel Is IOverridesUndoRedo Then
-                    CType(FocusedPanel, IOverridesUndoRedo).Undo()
+                If TypeOf FocusedPanel Is VelmeMex.WindowsForms.IOverridesUndoRedo Then
+                    CType(FocusedPanel, VelmeMex.WindowsForms.IOverridesUndoRedo).Undo()
                 Else
                     Dim ExecutedCmd As Command = _undoController.UndoLast()
                 End If
 
             Case "redo"
-                If TypeOf FocusedPanel Is IOverridesUndoRedo Then
-                    CType(FocusedPanel, IOverridesUndoRedo).Redo()
+                If TypeOf FocusedPanel Is VelmeMex.WindowsForms.IOverridesUndoRedo Then
+                    CType(FocusedPanel, VelmeMex.WindowsForms.IOverridesUndoRedo).Redo()
                 Else
                     Dim ExecutedCmd As Command = _undoController.RedoLast()
                 End If
@@ -1324,12 +1324,12 @@ Partial Public MustInherit Class frmProjectMain
     ''' and exactly one node to match.
     ''' </summary>
     Public Sub ClickFocusedPanelTreeNode(nodeKeyLike As String, Optional treeViewNameLike As String = "")
-        Dim controls As List(Of Control) = Util.GetAllChildControlsFlattened(FocusedPanel)
-        Dim treeView As TreeView = Nothing
+        Dim controls As List(Of Control) = VelmeMex.WindowsForms.Util.GetAllChildControlsFlattened(FocusedPanel)
+        Dim treeView As System.Windows.Forms.TreeView = Nothing
         If Not String.IsNullOrWhiteSpace(treeViewNameLike) Then
-            treeView = CType(controls.Single(Function(c) c.Name.ToLowerInvariant().Contains(treeViewNameLike.ToLowerInvariant())), TreeView)
+            treeView = CType(controls.Single(Function(c) c.Name.ToLowerInvariant().Contains(treeViewNameLike.ToLowerInvariant())), System.Windows.Forms.TreeView)
         Else
-            treeView = controls.OfType(Of TreeView)().Single()
+            treeView = controls.OfType(Of System.Windows.Forms.TreeView)().Single()
         End If
         If treeView Is Nothing Then Throw New Exception(String.Format("No treeview control found in {0}", FocusedPanel.Name))
         Dim node As TreeNode = VelmeMex.WindowsForms.Treeview.GetAllNodesFlattened(treeView).Single(Function(n) n.Name.ToLowerInvariant().Contains(nodeKeyLike.ToLowerInvariant()))
@@ -1659,12 +1659,12 @@ Partial Public MustInherit Class frmProjectMain
         Dim dlg As New frmWelcomeScreen(Application.Label, Application.Language, Application.SampleProjects, Application.HasVideoTutorials, Application.Settings)
         dlg.ShowDialog()
         Select Case dlg.Choice
-            Case frmWelcomeScreen.Choices.RenewLicense
+            Case frmWelcomeScreen.Choices.ActivateLicense
                 License.Action("activate")
-            Case frmWelcomeScreen.Choices.OpenSample
+            Case frmWelcomeScreen.Choices.BrowseSamples
                 Dim pnl As Control = GetPanel("pnlStartPage")
                 CType(pnl, pnlStartPage).ShowSampleProjects()
-            Case frmWelcomeScreen.Choices.SeeVideos
+            Case frmWelcomeScreen.Choices.WatchVideos
                 Dim pnl As Control = GetPanel("pnlStartPage")
                 CType(pnl, pnlStartPage).ShowVideos()
             Case frmWelcomeScreen.Choices.NewProject
@@ -1843,7 +1843,7 @@ Partial Public MustInherit Class frmProjectMain
 
             ' Panels that implement IOverridesUndoRedo handle undo themselves, so both buttons
             ' stay enabled with plain tooltips regardless of the controller's stack.
-            If TypeOf FocusedPanel Is IOverridesUndoRedo Then
+            If TypeOf FocusedPanel Is VelmeMex.WindowsForms.IOverridesUndoRedo Then
                 _Basetoolset.GetTool("Undo").Enabled = True
                 _Basetoolset.GetTool("Undo").Tooltip = _Strings("Undo")
                 _Basetoolset.GetTool("Redo").Enabled = True

@@ -82,8 +82,8 @@ Public Class frmProjectTemplates
         _xControls = New XControlList(Me, "Projects\" & Me.Name, False)
         _xControls.Localize(Application.Current.Language)
 
-        tiTemplates = ProjectTemplate.GetTemplates(ProjectTemplate.Types.Predefined)
-        userTemplates = ProjectTemplate.GetTemplates(ProjectTemplate.Types.UserDefined)
+        tiTemplates = ProjectTemplate.GetTemplates(ProjectTemplate.Types.VelmeMex)
+        userTemplates = ProjectTemplate.GetTemplates(ProjectTemplate.Types.User)
 
         Me.Text = _Strings("Title")
 

@@ -279,7 +279,7 @@ Public MustInherit Class pnlStartPage
 
     Private ReadOnly Property LastNewsUpdateDate As String
         Get
-            If IO.File.Exists(LastNewsXML) Then
+            If System.IO.File.Exists(LastNewsXML) Then
                 Dim info = New System.IO.FileInfo(LastNewsXML)
                 ' Returns "" when the news file does not exist.
                 Return info.LastWriteTime.ToLongDateString & " " & info.LastWriteTime.ToString("HH:mm:ss")
@@ -904,7 +904,7 @@ Public MustInherit Class pnlStartPage
             Case "eula"
                 wb.Visible = True
                 wb.BringToFront()
-                Dim eulaFolder As New IO.DirectoryInfo(Application.Folders.StartupPath("eula"))
+                Dim eulaFolder As New System.IO.DirectoryInfo(Application.Folders.StartupPath("eula"))
                 Dim eulaFile = eulaFolder.GetFiles("*.htm")
                 Dim eulaPath = eulaFile(0).FullName
                 ' The page shown is license_<Language>.htm. For example, Language "English" gives
@@ -1037,7 +1037,7 @@ Public MustInherit Class pnlStartPage
                 elemOuterHTML = Replace(elemOuterHTML, "width=630px", "", Compare:=CompareMethod.Text)
                 elemOuterHTML = Replace(elemOuterHTML, "width=630", "", Compare:=CompareMethod.Text)
 
-                Dim objWriter As New IO.StreamWriter(targetPath)
+                Dim objWriter As New System.IO.StreamWriter(targetPath)
                 objWriter.WriteLine("<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">")
                 objWriter.WriteLine("<html xmlns=""http://www.w3.org/1999/xhtml"" lang=""el"">")
                 objWriter.WriteLine("<head>")

@@ -9,5 +9,7 @@ namespace VelmeMex.Applications.WindowsForms.Utilities
         public string LatestVersion { get; set; }
         /// <summary>True when the licence's support plan has expired, so updates need a renewal.</summary>
         public bool LicenseExpired { get; set; }
+        /// <summary>Licence ids the server has revoked, added to the local list of revoked licences.</summary>
+        public string[] RevokedLicenses { get; set; }
     }
 }

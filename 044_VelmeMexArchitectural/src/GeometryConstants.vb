@@ -1,7 +1,18 @@
+Imports System.Runtime.CompilerServices
+
 ''' <summary>
-''' Angle constants the building model's sketches and surface discovery use by name.
+''' Angle constants and conversions the building model's sketches, tools and surface discovery use
+''' by name.
 ''' </summary>
 Public Module GeometryConstants
     ''' <summary>A right angle in radians.</summary>
     Public Const HalfPi As Double = System.Math.PI / 2
+
+    ''' <summary>
+    ''' Degrees to radians (see Geometry.Angle.DToR): DToR(90) or (90.0).DToR.
+    ''' </summary>
+    <Extension()>
+    Public Function DToR(nDegrees As Double, Optional truncate As Boolean = False) As Double
+        Return Global.VelmeMex.Geometry.Angle.DToR(nDegrees, truncate)
+    End Function
 End Module

@@ -193,12 +193,12 @@ Public MustInherit Class IFCExporter
         ' The serializer writes to a path, so the XML goes through a temp file that
         ' GetTempFileName creates empty first.
         XMLSerializer.SerializeToXml(filename, project)
-        Dim s As String = File.ReadAllText(filename)
+        Dim s As String = System.IO.File.ReadAllText(filename)
 
         ' Compress the XML file because of the VectorDraw text-property size limit (approximately 4500 chars)
         Dim encoded As String = Compression.CompressToBase64(s)
         ' The temp file is deleted only after its text has been read and compressed.
-        File.Delete(filename)
+        System.IO.File.Delete(filename)
         ' Stored as Base64 text so the compressed bytes fit into a text property.
         properties.Properties.AddItem("VelmeMex heating settings", encoded)
     End Sub

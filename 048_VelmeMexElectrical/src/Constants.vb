@@ -39,4 +39,24 @@ Public Class Constants
         Return New List(Of Double) From {6, 10, 15, 16, 18, 25, 35, 36, 42, 50, 55, 66, 70, 85, 110, 130, 150}
     End Function
 #End Region
+
+    ''' <summary>
+    ''' The DWG and DXF versions the drawings are exported in. The values are those of
+    ''' Drawings.Constants.AutoCADVersions, so a value converts to it unchanged when the drawing
+    ''' is saved (ExportSwitchBoardDrawings) and the integer stored as a list item ID keeps its
+    ''' meaning.
+    ''' </summary>
+    Public Enum AutoCADVersions
+        DWG_R12 = 6
+        DWG_2000 = 7
+        DWG_2004 = 8
+        DWG_2007 = 9
+        DWG_2010 = 10
+        DWG_2013 = 11
+        DXF_2004 = 1
+        DXF_2000 = 2
+        DXF_R12 = 3
+        DXF_2010 = 12
+        DXF_2013 = 13
+    End Enum
 End Class

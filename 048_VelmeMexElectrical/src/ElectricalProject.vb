@@ -943,7 +943,7 @@ Public Class ElectricalProject
     End Property
 #End Region
 
-    Public Property Units As Units Implements IProjectWithUnits.Units
+    Public Property Units As Units Implements IProjectWithUnits.Units, IProjectWithClimateData.Units
         Get
             Return _Units
         End Get

@@ -4,4 +4,7 @@
 Public Enum InstalledkWCategory
     LightingAndDevices = 1
     Machineries = 2
+    ''' <summary>No category chosen: the load counts in every category.</summary>
+    AllYears = 0
+= 2
 End Enum

@@ -53,9 +53,9 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
     ''' <summary>
     ''' This is the lowest database version accepted by CheckDBToConvert.
     ''' </summary>
-    Public Overrides ReadOnly Property SUPPORTED_VERSION As Version
+    Public Overrides ReadOnly Property SUPPORTED_VERSION As System.Version
         Get
-            Return New Version(13, 0, 0, 0)
+            Return New System.Version(13, 0, 0, 0)
         End Get
     End Property
 
@@ -68,7 +68,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
         Dim verRow = ProjectData.Tables("VERSION").Rows(0)
 
         ' Only APPLICATION_ID 1 or the running application's own Id is accepted.
-        If CInt(verRow("APPLICATION_ID")) <> 1 AndAlso CInt(verRow("APPLICATION_ID")) <> Current.Id Then Return Projects.ProjectConversionError.WasNewerConstructionApp
+        If CInt(verRow("APPLICATION_ID")) <> 1 AndAlso CInt(verRow("APPLICATION_ID")) <> VelmeMex.Applications.Application.Current.Id Then Return Projects.ProjectConversionError.WasNewerConstructionApp
 
         ' Only Major and Minor are compared. For example, 12.9 returns WasOlderDB, while 13.0 and
         ' later pass.
@@ -374,7 +374,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
         Catch ex As Exception
             ' The exception is rethrown only when Current.Id is 20. Otherwise conversion continues
             ' with a partly filled section.
-            If Current.Id = 20 Then Throw ex
+            If VelmeMex.Applications.Application.Current.Id = 20 Then Throw ex
         End Try
 
 
@@ -425,7 +425,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
             NewProject.InspectionProtocol.TestingCheckRemarks = projectRow("TESTING_CHECK_REMARKS").ToString
 
         Catch ex As Exception
-            If Current.Id = 20 Then Throw ex
+            If VelmeMex.Applications.Application.Current.Id = 20 Then Throw ex
         End Try
 
     End Sub
@@ -463,7 +463,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
             If projectRow.Row.Table.Columns.Contains("ELECTRICIAN_NO_FOREA") Then NewProject.Electrician.NoForea = projectRow("ELECTRICIAN_NO_FOREA").ToString
             If projectRow.Row.Table.Columns.Contains("ELECTRICIAN_PHONE") Then NewProject.Electrician.Phone = projectRow("ELECTRICIAN_PHONE").ToString
         Catch ex As Exception
-            If Current.Id = 20 Then Throw ex
+            If VelmeMex.Applications.Application.Current.Id = 20 Then Throw ex
         End Try
 
     End Sub
@@ -567,9 +567,9 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
                         ' The same is done for the grounding cable.
                         Dim nCableID As Integer = CorrectCableID(CInt(oRowView.Item("NEW_CABLEID")))
                         Dim incomerPoles As Integer = 1
-                        Dim oCable As Cable = Cables.SharedLib()(nCableID)
+                        Dim oCable As VelmeMex.Electrical.Elements.Cable = Cables.SharedLib()(nCableID)
 
-                        Dim oGroundingCable As Cable = Nothing
+                        Dim oGroundingCable As VelmeMex.Electrical.Elements.Cable = Nothing
 
                         Dim incomerTypeID As Integer = 1
 
@@ -738,8 +738,8 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
 
             Dim nCableID As Integer = CorrectCableID(CInt(oRowView.Item("NEW_CABLE_ID")))
             Dim Poles As Integer = 1
-            Dim oCable As Cable = Cables.SharedLib()(nCableID)
-            Dim oGroundingCable As Cable = Nothing
+            Dim oCable As VelmeMex.Electrical.Elements.Cable = Cables.SharedLib()(nCableID)
+            Dim oGroundingCable As VelmeMex.Electrical.Elements.Cable = Nothing
             Dim incomerCableType As Integer = 1
 
             ' This is the same cable fallback as for the incomer. The poles stay 1 when the cable

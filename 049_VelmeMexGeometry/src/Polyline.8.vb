@@ -26,6 +26,10 @@ Partial Public Class Polyline
         ''' <summary>The polyline's own flag decides: the same as LeaveAsIs.</summary>
         Auto = LeaveAsIs
         DoesNotMatter = LeaveAsIs
+        ''' <summary>Closed by a last vertex on the first: the same as Closed.</summary>
+        AddClosingVertex = Closed
+        ''' <summary>Open, ending at its last vertex: the same as Open.</summary>
+        OpenedByVertexes = Open
     End Enum
 
 End Class

@@ -25,7 +25,7 @@ Imports VelmeMex.WeatherFiles
 
 Partial Public Class HeatingProject
     Inherits VelmeMex.Projects.Project
-    Implements IProjectWithUnits, IProjectWithBuilding, IProjectWithQuantityEstimationAndPricing, IProjectWithPiping, IProjectWithProducts, IProjectWithClimateData, IProjectWithLocation, IProjectWithConstructionTypes
+    Implements IProjectWithUnits, IProjectWithBuilding, IProjectWithQuantityEstimationAndPricing, IProjectWithPiping, IProjectWithProducts, IProjectWithClimateData, IProjectWithLocation, IProjectWithConstructionTypes, IProjectWithBuildingCalculations, VelmeMex.Climatisation.IProjectWithWeatherData
 
     Public Function GetMaterialSurveyor() As Surveyor(Of VelmeMex.QuantityEstimation.Item)
         Dim Surveyor As New Surveyor(Of VelmeMex.QuantityEstimation.Item)

@@ -48,7 +48,7 @@ namespace VelmeMex.Tests
         public static UltraTree GetUltraTree(string treeName = "")
             => FocusedPanelTester.GetControls<UltraTree>().FirstOrDefault(x => x.Name == treeName);
         public static TreeViewTester GetLibTree(string treeName = "") => FocusedLibPanelTester.GetTreeViewTester(treeName);
-        public static IEnumerable<TreeNode> GetTreeNodesFlattened(string treeName = "") => FocusedPanelTester.GetTreeViewTester(treeName).TreeViewControl.GetAllNodesFlattened();
+        public static IEnumerable<TreeNode> GetTreeNodesFlattened(string treeName = "") => FocusedPanelTester.GetTreeViewTester(treeName).GetAllNodesFlattened();
         public static string GetTreeTextualRepresentation(string treeName = "") => FocusedPanelTester.GetTreeViewTester(treeName).GetTextualRepresentation();
         public static string GetGridTextualRepresentation(string gridName = "") => FocusedPanelTester.GetGrid(gridName).GetTextualRepresentation();
 

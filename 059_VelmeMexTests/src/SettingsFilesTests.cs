@@ -6,6 +6,7 @@ using VelmeMex.SourceCode;
 using VelmeMex.TSystem;
 using VelmeMex.TSystem.IO;
 using System.IO;
+using File = System.IO.File;
 using System.Linq;
 
 namespace VelmeMex.Tests {

@@ -59,14 +59,14 @@ namespace VelmeMex.Tests {
 		static public void AssertDoublesAreNotEqual(double a, double b, double threshold = 0.001) {
 			// The tolerance is absolute and the comparison is strict. A difference exactly equal
 			// to threshold counts as equal here and as not equal below.
-			Assert.IsFalse( Math.Abs(a - b) < threshold );
+			Assert.IsFalse( System.Math.Abs(a - b) < threshold );
 		}
 
 		static public void AssertDoublesAreEqual(double a, double b, double threshold = 0.001) {
-			Assert.IsTrue( Math.Abs(a - b) < threshold );
+			Assert.IsTrue( System.Math.Abs(a - b) < threshold );
 		}
 		static public void AssertDecimalsAreEqual(decimal a, decimal b, decimal threshold = 0.001m) {
-			Assert.IsTrue(Math.Abs(a - b) < threshold);
+			Assert.IsTrue(System.Math.Abs(a - b) < threshold);
 		}
 
 		/// <summary>

@@ -626,6 +626,8 @@ namespace VelmeMex.Applications
         /// </summary>
         public static string Language { get; set; } = "English";
         public static string L(string englishText, string greekText, string language = null) => Localize(englishText, greekText, language ?? Language);
+        /// <summary>The English or the Greek one of two values of any type, by the language as L chooses.</summary>
+        public static T L<T>(T englishValue, T greekValue) => (Language ?? "").ToLowerInvariant() == "greek" ? greekValue : englishValue;
         /// <summary>
         /// The comparison ignores case, and any language other than "greek" falls back to English.
         /// A null language throws.

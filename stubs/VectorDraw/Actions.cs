@@ -10,7 +10,7 @@ using VectorDraw.Professional.vdPrimaries;
 namespace VectorDraw.Render
 {
     /// <summary>A render target: it keeps the figures drawn to it since the last Clear.</summary>
-    public class vdRender
+    public partial class vdRender
     {
         public List<vdFigure> Drawn { get; } = new List<vdFigure>();
         public void Clear() { Drawn.Clear(); }
@@ -20,7 +20,7 @@ namespace VectorDraw.Render
 namespace VectorDraw.Actions
 {
     /// <summary>A running user action on a layout: the cursor point, the reference point and the render.</summary>
-    public class BaseAction
+    public partial class BaseAction
     {
         public BaseAction() { }
         public BaseAction(vdLayout layout) { Layout = layout; }
@@ -37,7 +37,7 @@ namespace VectorDraw.Actions
 namespace VectorDraw.Professional.Actions
 {
     /// <summary>The idle action that follows the cursor when no command runs.</summary>
-    public class ActionManager : VectorDraw.Actions.BaseAction
+    public partial class ActionManager : VectorDraw.Actions.BaseAction
     {
         public ActionManager() { }
         public ActionManager(vdLayout layout) : base(layout) { }

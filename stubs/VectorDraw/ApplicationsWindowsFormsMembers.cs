@@ -153,7 +153,22 @@ namespace vdControls
             StatusBar = 4,
             ToolBar = 5,
             Menu = 6,
-            Scrollable = 7
+            Scrollable = 7,
+            Ruler = 8,
+            Grid = 9,
+            UcsIcon = 10,
+            EnableViewFrame = 11,
+            Full = 12,
+            GroupLayout = 13,
+            // Other names 044 (Architectural) uses for the panes above.
+            Cmdline = CommandLine, ShowCommandPrompt = CommandLine,
+            Layout = LayoutTab, ShowLayoutTabs = LayoutTab, LayoutDocumentTabs = LayoutTab, ShowLayoutsPanel = LayoutTab,
+            LayoutOutLookButtons_Minimal = LayoutTab, MultiRowBalanced = LayoutTab, SingleRowSizeToFit = LayoutTab, ShowCustomLayoutText = LayoutTab,
+            Properties = PropertyGrid, PropertiesExplorer = PropertyGrid, ShowPropertiesPalette = PropertyGrid,
+            MenuBar = Menu, OpenSaveSQL = Menu,
+            Scrollbar = Scrollable, ScrollBars = Scrollable, ShowHorizScrollbar = Scrollable, ShowHorizontalScrollBar = Scrollable,
+            ShowVertScrollbar = Scrollable, ShowVerticalScrollBar = Scrollable,
+            Rulers = Ruler, FullScreen = Full
         }
 
         private readonly HashSet<LayoutStyle> _shown = new HashSet<LayoutStyle>();
@@ -234,6 +249,12 @@ namespace VectorDraw.Professional.ActionUtilities
         public static bool View3D_VINE(vdDocument doc) { return Interactive(doc, "3DVINE"); }
         public static bool View3D_Render(vdDocument doc) { return Interactive(doc, "3DRender"); }
         public static bool View3D_Hide(vdDocument doc) { return Interactive(doc, "3DHide"); }
+        public static bool View3D_Wire2d(vdDocument doc) { return Interactive(doc, "3DWire2d"); }
+        public static bool PanEx(vdDocument doc) { return Interactive(doc, "Pan"); }
+        /// <summary>Clipboard commands pick the figures on the drawing: nobody picks here.</summary>
+        public static bool ClipCopyEx(vdDocument doc) { return Interactive(doc, "ClipCopy"); }
+        public static bool ClipCutEx(vdDocument doc) { return Interactive(doc, "ClipCut"); }
+        public static bool ClipPasteEx(vdDocument doc) { return Interactive(doc, "ClipPaste"); }
     }
 }
 

@@ -16,7 +16,7 @@ namespace VectorDraw.Professional.Control
 
     /// <summary>The drawing surface: a plain control holding the active document.</summary>
     [ToolboxItem(false)]
-    public class VectorDrawBaseControl : UserControl
+    public partial class VectorDrawBaseControl : UserControl
     {
         private vdDocument _document;
 

@@ -45,17 +45,6 @@ namespace VectorDraw.Professional.vdObjects
         public vdLayouts() : base(l => l.Name) { }
     }
 
-    /// <summary>Background and render settings the code sets.</summary>
-    [Serializable]
-    public class vdRenderGlobalProperties
-    {
-        public bool ShowUCSAxis { get; set; }
-        public Color SelectingCrossColor { get; set; } = Color.Green;
-        public Color SelectingWindowColor { get; set; } = Color.Blue;
-        public bool AxisSize { get; set; }
-        public string CustomRenderTypeName { get; set; } = "";
-    }
-
     /// <summary>The drawing document.</summary>
     [Serializable]
     public partial class vdDocument : vdPrimary
@@ -84,7 +73,7 @@ namespace VectorDraw.Professional.vdObjects
         public vdTextStyles TextStyles { get; } = new vdTextStyles();
         public vdDimstyles DimStyles { get; } = new vdDimstyles();
         public vdPalette Palette { get; } = new vdPalette { Color.Black, Color.Red, Color.Yellow, Color.Green, Color.Cyan, Color.Blue, Color.Magenta, Color.White };
-        public vdRenderGlobalProperties GlobalRenderProperties { get; } = new vdRenderGlobalProperties();
+        public VectorDraw.Render.vdRenderGlobalProperties GlobalRenderProperties { get; } = new VectorDraw.Render.vdRenderGlobalProperties();
         public Color Background { get; set; } = Color.White;
         public bool ShowUCSAxis { get; set; }
         public bool EnableAutoGripOn { get; set; } = true;

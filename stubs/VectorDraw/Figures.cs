@@ -440,7 +440,7 @@ namespace VectorDraw.Professional.vdFigures
     }
 
     [Serializable]
-    public class vdMText : vdText
+    public partial class vdMText : vdText
     {
         public vdMText() { }
         public vdMText(vdDocument doc) : base(doc) { }

@@ -159,7 +159,7 @@ namespace VectorDraw.Professional.vdPrimaries
 
     /// <summary>A drawing layer.</summary>
     [Serializable]
-    public class vdLayer : vdPrimary
+    public partial class vdLayer : vdPrimary
     {
         public vdLayer() { }
         public vdLayer(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; }

@@ -17,6 +17,7 @@ Friend Class ErrorReportingTestApplication
     Public Overrides ReadOnly Property ProjectSchemaVersion As Version = New Version(1, 0)
     Public Overrides ReadOnly Property ProjectTemplateFile As String = ""
     Public Overrides ReadOnly Property Icon As String = ""
+    Public Overrides ReadOnly Property Version As Version = New Version(1, 0, 0, 0)
     Public Overrides ReadOnly Property FileExtensions As List(Of String) = New List(Of String) From {".test"}
     Public Overrides Function GetAppSpecificTypeNameReplacements() As Dictionary(Of String, String)
         Return Nothing

@@ -748,7 +748,7 @@ Namespace Elements
             End Get
         End Property
 
-        Public ReadOnly Property Item(columnName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
+        Private ReadOnly Property DataErrorItem(columnName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
             Get
                 Return _errInfo(columnName)
             End Get

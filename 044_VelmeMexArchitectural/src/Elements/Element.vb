@@ -222,6 +222,16 @@ Public MustInherit Class Element
     End Property
 
     ''' <summary>
+    ''' The names of the properties the user edits on the element: in the simple view the few that
+    ''' place it, otherwise all of them. By default the properties it shares with elements of its type.
+    ''' </summary>
+    Public Overridable ReadOnly Property EditableProperties(Optional ByVal SimpleView As Boolean = True) As String()
+        Get
+            Return CommonProperties.ToArray()
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The heights the element covers; by default its bounding box from bottom to top.
     ''' </summary>
     Public Overridable ReadOnly Property HeightSpan As HeightSpan

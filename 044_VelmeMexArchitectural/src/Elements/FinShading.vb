@@ -13,20 +13,20 @@ Namespace Elements
     Private _LeftType As New TInteger(undefinedValue:=1)
     Private _LeftShadingElement As New ObjectReference
     Private _LeftShadeLine As Line
-    Private _LeftNotes As New TString(allowCRLF:=True)
+    Private _LeftNotes As New TString(PropertyType:=SchemaInfo.PropType.MultilineText)
 
     Private _RightType As New TInteger(undefinedValue:=1)
     Private _RightShadingElement As New ObjectReference
     Private _RightShadeLine As Line
-    Private _RightNotes As New TString(allowCRLF:=True)
+    Private _RightNotes As New TString(PropertyType:=SchemaInfo.PropType.MultilineText)
 
-    Private _UserModification As New TString(allowCRLF:=True)
-    Private _FactorLeftHeating As New TDouble(UndefinedValue:=0)
-    Private _FactorLeftCooling As New TDouble(UndefinedValue:=0)
-    Private _FactorRightHeating As New TDouble(UndefinedValue:=0)
-    Private _FactorRightCooling As New TDouble(UndefinedValue:=0)
-    Private _FactorHeating As New TDouble(UndefinedValue:=0)
-    Private _FactorCooling As New TDouble(UndefinedValue:=0)
+    Private _UserModification As New TString(PropertyType:=SchemaInfo.PropType.MultilineText)
+    Private _FactorLeftHeating As New TDouble(value:=0)
+    Private _FactorLeftCooling As New TDouble(value:=0)
+    Private _FactorRightHeating As New TDouble(value:=0)
+    Private _FactorRightCooling As New TDouble(value:=0)
+    Private _FactorHeating As New TDouble(value:=0)
+    Private _FactorCooling As New TDouble(value:=0)
 
     Public Sub New()
 

@@ -302,7 +302,7 @@ Namespace Elements
     Public Overrides Sub UpdateGeometry(Optional Args As Object = Nothing)
       _Grips.Clear()
       ' The box is built before the grips because Polyline and IsPointInside read it.
-      _BoundingBox = New Box(_BottomLeft, Width, Height)
+      _BoundingBox = New Global.VelmeMex.Geometry.Box(_BottomLeft, Width, Height)
       'Grips
       _Grips.Clear()
       ' Grips go bottom-left, then centre, then counterclockwise through the edge midpoints and

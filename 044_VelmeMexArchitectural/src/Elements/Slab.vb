@@ -20,32 +20,32 @@ Public Class Slab
 
     Inherits Element
     Implements IHasConstructionType, INeedsInitialization, IHasResources, IOverhangShadingElement
-    Private _Elevation As New TDoubleU(0, LengthUnit.cm, , "N3", MinimumValue:= -10, MaximumValue:=10, Increment:=0.1, CategoryName:="Cat_General", Description:="Το υψόμετρο του τοίχου. Σχετικό με το υψόμετρο του ορόφου.")
+    Private _Elevation As New TDoubleU(0, Global.VelmeMex.Units.Length.cm, , "N3", Min:= -10, Max:=10, Increment:=0.1, Category:="Cat_General", Comments:="Το υψόμετρο του τοίχου. Σχετικό με το υψόμετρο του ορόφου.")
     Private _ConstructionType As New ObjectReference
 
     Private _OuterPolyline As New Polyline
     Private _Holes As New TList(Of Polyline)
-    Private _IsInterior As New TBoolean(False, Description:="Ενδιάμεση πλάκα. Αν είναι αληθές τότε οι οριζόντιες επιφάνειες που προκύπουν σημαίνονται ως μη συμμετέχουσες.", CategoryName:="Cat_General", PT:=SchemaInfo.PropType.VisibleProperty, EnumerationSource:="YesNo")
+    Private _IsInterior As New TBoolean(False, Comments:="Ενδιάμεση πλάκα. Αν είναι αληθές τότε οι οριζόντιες επιφάνειες που προκύπουν σημαίνονται ως μη συμμετέχουσες.", Category:="Cat_General", PropertyType:=SchemaInfo.PropType.VisibleProperty, Format:="YesNo")
 
     Private _GroundContacts As New TList(Of Polyline)
-    Private _DepthZ As New TDoubleU(0, LengthUnit.cm, , "N3", MinimumValue:=0, MaximumValue:=100, Increment:=0.1, CategoryName:="Cat_General")  'Το βάθος προέκτασής της στο έδαφος
+    Private _DepthZ As New TDoubleU(0, Global.VelmeMex.Units.Length.cm, , "N3", Min:=0, Max:=100, Increment:=0.1, Category:="Cat_General")  'Το βάθος προέκτασής της στο έδαφος
 
     Private _GroundHatchPattern As New TString("CROSS")
     ''' <summary>
     ''' Every bit is set in the three Decimal parts, so these bounds are Decimal.MinValue and
     ''' Decimal.MaxValue and do not limit the value.
     ''' </summary>
-    Private _GroundHatchScale As New TDouble(0.03, Minimum:=New Decimal(-1, -1, -1, True, 0), Maximum:=New Decimal(-1, -1, -1, False, 0), Increment:=1)
-    Private _Transparency As New TDouble(0, , "N0", Minimum:=0, Maximum:=100, Increment:=10D, CategoryName:="Cat_General")
-    Private _EnergySetting As New TInteger(0, Minimum:=New Decimal(-1, -1, -1, True, 0), Maximum:=New Decimal(-1, -1, -1, False, 0), Increment:=1)
-    Private _SurfaceBU As New TDouble(0.5, CategoryName:="", Description:="", Minimum:=New Decimal(-1, -1, -1, True, 0), Maximum:=New Decimal(-1, -1, -1, False, 0), Increment:=1, UnitString:="")
+    Private _GroundHatchScale As New TDouble(0.03, Min:=New Decimal(-1, -1, -1, True, 0), Max:=New Decimal(-1, -1, -1, False, 0), Increment:=1)
+    Private _Transparency As New TDouble(0, , "N0", Min:=0, Max:=100, Increment:=10D, Category:="Cat_General")
+    Private _EnergySetting As New TInteger(0, Min:=New Decimal(-1, -1, -1, True, 0), Max:=New Decimal(-1, -1, -1, False, 0), Increment:=1)
+    Private _SurfaceBU As New TDouble(0.5, Category:="", Comments:="", Min:=New Decimal(-1, -1, -1, True, 0), Max:=New Decimal(-1, -1, -1, False, 0), Increment:=1, symbol:="")
 
     Private _AbsoluteTopSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "N3", Decimal.MinValue, Decimal.MaxValue, Decimal.One, "", "", False, "Cat_General")
-    Private _AbsoluteTopUnit As Integer = LengthUnit.cm
+    Private _AbsoluteTopUnit As Integer = Global.VelmeMex.Units.Length.cm
     Private _AbsoluteBottomSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "N3", Decimal.MinValue, Decimal.MaxValue, Decimal.One, "", "", False, "Cat_General")
-    Private _AbsoluteBottomUnit As Integer = LengthUnit.cm
+    Private _AbsoluteBottomUnit As Integer = Global.VelmeMex.Units.Length.cm
     Private _TopSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "N3", Decimal.MinValue, Decimal.MaxValue, Decimal.One, "", "", False, "Cat_General")
-    Private _TopUnit As Integer = LengthUnit.cm
+    Private _TopUnit As Integer = Global.VelmeMex.Units.Length.cm
     Private _USchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "U", "N3", Decimal.MinValue, Decimal.MaxValue, Decimal.One, "", "", False, "Cat_PhysicalProperties", SchemaInfo.PropType.PhysicalProperty)
     Private _UUnit As Integer = 1301
     Protected _UmaxSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "Umax", "N3", Decimal.MinValue, Decimal.MaxValue, Decimal.One, "", "", False, "Cat_PhysicalProperties", SchemaInfo.PropType.PhysicalProperty)
@@ -405,10 +405,10 @@ Public Class Slab
    
     Public Overrides Function GetOutline(Document As vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As List(Of vdFigure)
         Dim pls As New List(Of vdFigure)
-        pls.Add(OuterPolyline.ToVdPolyline(Document, color, closed:=Polyline.ClosedFlagArgument.Closed))
+        pls.Add(OuterPolyline.ToVdPolyline(Document, color, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed))
         If Holes.Count > 0 Then
             For Each h As Polyline In Holes
-                pls.Add(h.ToVdPolyline(Document, color, closed:=Polyline.ClosedFlagArgument.Closed))
+                pls.Add(h.ToVdPolyline(Document, color, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed))
             Next
         End If
         Return pls
@@ -582,7 +582,7 @@ Public Class Slab
     Private Function GetRender3dFigures(document As vdDocument, selected As Boolean) As IEnumerable(Of vdFigure)
         Dim pls As New List(Of vdFigure)
 
-        Dim outline As vdPolyline = OuterPolyline.ToVdPolyline(document, Color.Black, closed:=Polyline.ClosedFlagArgument.Closed)
+        Dim outline As vdPolyline = OuterPolyline.ToVdPolyline(document, Color.Black, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)
         outline.Flag = VdConstPlineFlag.PlFlagCLOSE
         outline.ExtrusionVector = New VectorDraw.Geometry.Vector(0, 0, 1)
         For Each v As VectorDraw.Geometry.Vertex In outline.VertexList
@@ -644,7 +644,7 @@ Public Class Slab
         For Each p As Polyline In GroundContacts
             Dim phGc As New vdPolyhatch(document)
             Dim s As New vdCurves
-            Dim gc As vdPolyline = p.ToVdPolyline(document, Color.Black, closed:=Polyline.ClosedFlagArgument.Closed)
+            Dim gc As vdPolyline = p.ToVdPolyline(document, Color.Black, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)
             gc.Flag = VdConstPlineFlag.PlFlagCLOSE
             For Each v As VectorDraw.Geometry.Vertex In gc.VertexList
                 v.z += Floor.Elevation
@@ -667,11 +667,11 @@ Public Class Slab
     Private Function GetWireframeFigures(document As vdDocument) As List(Of vdFigure)
         Dim pls As New List(Of vdFigure)
         For Each c As Polyline In Holes.Concat({OuterPolyline})
-            Dim bottom As vdPolyline = c.ToVdPolyline(document, Color.LightGray, closed:=Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation)
+            Dim bottom As vdPolyline = c.ToVdPolyline(document, Color.LightGray, OverrideClosedflag:=Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation)
             pls.Add(bottom)
             ' Both outlines come from the same polyline, so vertex i of the bottom matches vertex
             ' i of the top for the vertical edges.
-            Dim topOutline As vdPolyline = c.ToVdPolyline(document, Color.LightGray, closed:=Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation + Thickness)
+            Dim topOutline As vdPolyline = c.ToVdPolyline(document, Color.LightGray, OverrideClosedflag:=Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation + Thickness)
             pls.Add(topOutline)
 
             For i As Integer = 0 To bottom.VertexList.Count - 1

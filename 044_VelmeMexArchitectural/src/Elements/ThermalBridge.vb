@@ -72,7 +72,7 @@ Public Class ThermalBridge
     ''' <summary>
     ''' The default is 0.01 and values are limited to the range -100 to 100.
     ''' </summary>
-    Private _psi As New TDoubleU(0.01, eDoubleUnitsType.InfluenceCoefficient, , "N3", -100, 100, 0.01, IsLibraryFieldLater:=True)
+    Private _psi As New TDoubleU(0.01, Global.VelmeMex.Units.LinearThermalTransmittance.watt_per_m_k, , "N3", -100, 100, 0.01)
     Private _FromLine As New Line, _ToLine As New Line
     Private _AttachedToElement As New ObjectReference
 
@@ -80,11 +80,11 @@ Public Class ThermalBridge
     Private _Surface As New ObjectReference 'Only for surface
     Private _AddedBy As New TInteger(0, eAccess:=eAccess.Internal)
     Private _ContactType As New TInteger(10, eAccess:=eAccess.Internal)
-    Private _UserSpecifiedLength As New TDouble(IsLibraryFieldLater:=True)
-    Private _TopBeforeRoof As New TDouble(IsLibraryFieldLater:=True)
+    Private _UserSpecifiedLength As New TDouble()
+    Private _TopBeforeRoof As New TDouble()
 
 
-    Private _Bi As New TDouble(IsLibraryFieldLater:=True)
+    Private _Bi As New TDouble()
 
 
     <LocalizedNamesAttribute("Description", "Περιγραφή"), PropertyCategoryAttribute(PropertyCategory.General)>

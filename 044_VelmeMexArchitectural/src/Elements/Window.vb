@@ -245,10 +245,10 @@ Namespace Elements
 					Dim polyR As vdPolyline = GetRightFace().ToVdPolyline(d, color, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.AddClosingVertex, Nothing, False, "", Nothing)
 					' Both faces are raised by the floor elevation. This must happen before the
 					' connecting lines below are built from these vertices.
-					For Each v As Vertex In polyL.VertexList
+					For Each v As Global.VelmeMex.Geometry.Vertex In polyL.VertexList
 						v.Z += Floor.Elevation
 					Next
-					For Each v As Vertex In polyR.VertexList
+					For Each v As Global.VelmeMex.Geometry.Vertex In polyR.VertexList
 						v.Z += Floor.Elevation
 					Next
 					' Each left-face vertex is joined across the wall thickness, in the same

@@ -62,7 +62,7 @@ Public Class aPoint
     ''' The unsnapped point keeps only X and Y, with Z 0 and view unit -1. Z is stored only on the
     ''' snapped point.
     ''' </summary>
-    Public Sub New(nX As Double, nY As Double, nZ As Double, nUnit As Integer, Optional Element As Element = Nothing,
+    Public Sub New(nX As Double, nY As Double, Optional nZ As Double = 0, Optional nUnit As Integer = 801, Optional Element As Element = Nothing,
                    Optional Type As PointType = PointType.Undefined, Optional Priority As Integer = -1, Optional sTag As String = Nothing)
         _Unsnapped = New Point(nX, nY, 0, nUnit, -1)
         Unit = nUnit

@@ -165,6 +165,20 @@ Public Class ThermalBridge
 
 #End Region
 
+#Region "Conversion"
+
+    ''' <summary>
+    ''' The library bridge as a bridge of the building model (an opening type's sides, top and
+    ''' base): its code, its name as the library name and its Ψ. The model bridge gets its lines
+    ''' where it is placed.
+    ''' </summary>
+    Public Shared Widening Operator CType(b As ThermalBridge) As Elements.ThermalBridge
+        If b Is Nothing Then Return Nothing
+        Return New Elements.ThermalBridge() With {.Code = b.Code, .LibName = b.Name, .Psi = b.Psi}
+    End Operator
+
+#End Region
+
 #Region "Image generation"
 
     ''' <summary>

@@ -36,7 +36,7 @@ Namespace Sketches
                 Figure1.PenColor.SystemColor = color
             End If
             Figure1.HatchProperties = New vdHatchProperties
-            Figure1.HatchProperties.FillMode = Constants.VdConstFill.VdFillModeSolid
+            Figure1.HatchProperties.FillMode = Global.VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid
             Figure1.Label = "SnapToPoint"
             Figures.Add(Figure1)
 
@@ -53,7 +53,7 @@ Namespace Sketches
             figure1.Radius = d.ActiveLayOut.PixelSize * GripPixelSize
             figure1.PenColor.SystemColor = Drawing.Color.Green
             figure1.HatchProperties = New vdHatchProperties
-            figure1.HatchProperties.FillMode = Constants.VdConstFill.VdFillModeSolid
+            figure1.HatchProperties.FillMode = Global.VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid
             figures.Add(figure1)
 
 
@@ -87,7 +87,7 @@ Namespace Sketches
             ' centre the 7-pixel square on the grip.
             f.InsertionPoint = New gPoint(grip.X - s / 2, grip.Y - s / 2)
             f.PenColor.IsForGround = True
-            f.LineWeight = Constants.VdConstLineWeight.VdLW_100
+            f.LineWeight = Global.VectorDraw.Professional.Constants.VdConstLineWeight.VdLW_100
             Return f
         End Function
 
@@ -200,7 +200,7 @@ Namespace Sketches
             Return figs
         End Function
 
-        Public Shared Function GetMarkX(ByVal document As vdDocument, ByVal point As Point, Optional ByVal color As Drawing.Color = Nothing, Optional ByVal radiusPixels As Integer = 10, Optional ByVal lineWeight As Constants.VdConstLineWeight = Constants.VdConstLineWeight.VdLW_0) As List(Of vdPrimaries.vdFigure)
+        Public Shared Function GetMarkX(ByVal document As vdDocument, ByVal point As Point, Optional ByVal color As Drawing.Color = Nothing, Optional ByVal radiusPixels As Integer = 10, Optional ByVal lineWeight As Global.VectorDraw.Professional.Constants.VdConstLineWeight = Global.VectorDraw.Professional.Constants.VdConstLineWeight.VdLW_0) As List(Of vdPrimaries.vdFigure)
             Dim radius As Double
 
             radius = document.ActiveLayOut.PixelSize * radiusPixels
@@ -299,7 +299,7 @@ Namespace Sketches
             End If
             If Filled Then
                 c.HatchProperties = New vdHatchProperties
-                c.HatchProperties.FillMode = Constants.VdConstFill.VdFillModeSolid
+                c.HatchProperties.FillMode = Global.VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid
             End If
             c.Center = g
 
@@ -446,7 +446,7 @@ Namespace Sketches
             p.PenColor.SystemColor = Drawing.Color.Blue
 
             p.HatchProperties = New vdHatchProperties
-            p.HatchProperties.FillMode = Constants.VdConstFill.VdFillModeSolid
+            p.HatchProperties.FillMode = Global.VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid
             p.HatchProperties.FillColor.SystemColor = System.Drawing.Color.FromArgb(232, 241, 255)
             ' The light fill is alpha-blended so elements under the window stay visible.
             p.HatchProperties.FillColor.AlphaBlending = 100
@@ -485,7 +485,7 @@ Namespace Sketches
                     vertices.Add(secondLine.ToPoint)
                     vertices.Add(secondLine.FromPoint)
 
-                    result.Add(New Polyline(vertices, False).ToVdPolyline(d, Nothing, Constants.VdConstLineWeight.VdLW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
+                    result.Add(New Polyline(vertices, False).ToVdPolyline(d, Nothing, Global.VectorDraw.Professional.Constants.VdConstLineWeight.VdLW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
 
             End Select
 

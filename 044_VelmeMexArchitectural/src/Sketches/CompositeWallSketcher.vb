@@ -68,7 +68,7 @@ Public Class CompositeWallSketcher
     Private Function GetWallPartFigures(width As Double, length As Double, height As Double,
                                         point As Point, text As String, color As Color, Optional rotation As Double = 0,
                                         Optional textColor As Color = Nothing) As vdFigure()
-        Dim pl = (New Rectangle(point, width, length)).ToPolyline
+        Dim pl = (New Global.VelmeMex.Geometry.Rectangle(point, width, length)).ToPolyline
         Dim pface = GetPolyfaceFromBase(document, pl, height, color)
 
         Dim t = New vdText(document, text, New gPoint(0, 0), 0.1) With {.HorJustify = 6, .VerJustify = 100}

@@ -1362,7 +1362,7 @@ Namespace Sketches
 												  Optional sLayer As String = "", Optional sDimensionStyle As String = "",
 												  Optional sLabel As String = "")
 
-			Dim theDimStyle As vdPrimaries.vdDimstyle = Document.DimStyles.FindName(sDimensionStyle)
+			Dim theDimStyle As vdObjects.vdDimstyle = Document.DimStyles.FindName(sDimensionStyle)
 
 			' An unknown or empty style name falls back to the standard style.
 			If theDimStyle Is Nothing Then theDimStyle = Document.DimStyles.Standard

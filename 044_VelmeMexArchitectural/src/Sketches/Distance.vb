@@ -21,7 +21,7 @@ Public Class Distance
     Public ExtraText As String
     Public TextWidth As Double
     Public Length As Double
-    Public Sub New(pp1 As Point, pp2 As Point, nTextHeight As Double, sUnit As String, nDecimalPlaces As Integer, nOffset As Double,
+    Public Sub New(pp1 As Point, pp2 As Point, nTextHeight As Double, sUnit As String, Optional nDecimalPlaces As Integer = 2, Optional nOffset As Double = 0,
                    Optional ByVal lLeftVertical As Boolean = True, Optional ByVal lRightVertical As Boolean = True, Optional sExtraText As String = "",
                    Optional ByVal nOverideLength As Double = -1)
         p1 = pp1
@@ -93,7 +93,7 @@ Public Class Distance
 
         End If
 
-        Dim t As New vdFigures.vdText(d, TextDistance, p10.Polar(Angle, Distance / 2).TogPoint(), TextHeight, Constants.VdConstHorJust.vdTextHorMid, Constants.VdConstVerJust.vdTextVerMid, Nothing)
+        Dim t As New vdFigures.vdText(d, TextDistance, p10.Polar(Angle, Distance / 2).TogPoint(), TextHeight, Global.VectorDraw.Professional.Constants.VdConstHorJust.vdTextHorMid, Global.VectorDraw.Professional.Constants.VdConstVerJust.vdTextVerMid, Nothing)
         ' Angles over PI/2 and up to 3PI/2 get a half turn so the text is not upside down, e.g.
         ' 3PI/4 becomes 7PI/4.
         Select Case Angle

@@ -890,5 +890,37 @@ Public Class Sketch
 		Figures = New List(Of vdFigure)
 	End Sub
 
+	''' <summary>
+	''' Whether the element was sketched as selected.
+	''' </summary>
+	Public Selected As Boolean
+
+	''' <summary>
+	''' A sketch of the element holding the figures. A draw order, when given, is set on the figures
+	''' that have none yet.
+	''' </summary>
+	Public Sub New(ByVal element As Elements.Element, ByVal figures As List(Of vdFigure), Optional ByVal selected As Boolean = False, Optional ByVal drawOrder As String = "")
+		Me.Element = element
+		Me.Figures = If(figures, New List(Of vdFigure))
+		Me.Selected = selected
+		If Not String.IsNullOrWhiteSpace(drawOrder) Then SetDrawOrder(Me.Figures, drawOrder, Sketcher2D.SetDrawOrderMethod.OnlyToFiguresWithBlankLabel)
+	End Sub
+
+	''' <summary>
+	''' The draw order FloorSketch gives figures that have none.
+	''' </summary>
+	Public Const DefaultDrawOrder As String = "019"
+
+	''' <summary>
+	''' Writes the draw order (the figure label) on the figures; see Sketcher2D.SetDrawOrder.
+	''' </summary>
+	Public Shared Sub SetDrawOrder(ByVal figs As List(Of vdFigure), Optional ByVal drawOrder As String = DefaultDrawOrder, Optional ByVal setDrawOrderMethod As Sketcher2D.SetDrawOrderMethod = Sketcher2D.SetDrawOrderMethod.ToAllFigures)
+		Sketcher2D.SetDrawOrder(figs, drawOrder, setDrawOrderMethod)
+	End Sub
+
+	Public Shared Sub SetDrawOrder(ByVal v As vdFigure, ByVal drawOrder As String)
+		Sketcher2D.SetDrawOrder(v, drawOrder)
+	End Sub
+
 End Class
 End Namespace

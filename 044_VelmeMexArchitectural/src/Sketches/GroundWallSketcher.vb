@@ -49,7 +49,7 @@ Public Class GroundWallSketcher
             ' X is an unsigned distance from the wall's left line. Y adds the opening, floor and
             ' wall elevations.
             Dim location As New Point(x, o.Elevation + wall.Floor.Elevation + wall.Elevation)
-            Dim r As New Box(location, o.Width, o.Height)
+            Dim r As New Global.VelmeMex.Geometry.Box(location, o.Width, o.Height)
             Dim p = r.ToPolyline
             figures.Add(p.ToVdPolyline(document, fillColor:=Color.White))
             Dim t = New vdText(document, o.Name, r.Center.TogPoint, 0.1) With {.HorJustify = VdConstHorJust.VdTextHorCenter, .VerJustify = VdConstVerJust.VdTextVerBotom}
@@ -92,12 +92,12 @@ Public Class GroundWallSketcher
 
     End Function
 
-    Public ReadOnly Property ExtendsBox As Box
+    Public ReadOnly Property ExtendsBox As Global.VelmeMex.Geometry.Box
         Get
             ' WithY sets Y to -3.5 rather than shifting it. With a length of 10 and a margin of 2,
             ' the box spans x from -2 to 12, a width of 14.
             Dim location As Point = wallCalculator.Rectangle.BottomLeft.WithX(-Me.sidesMargin).WithY(-3.5)
-            Return New Box(location, wall.Length + Me.sidesMargin * 2, wall.Height + 4)
+            Return New Global.VelmeMex.Geometry.Box(location, wall.Length + Me.sidesMargin * 2, wall.Height + 4)
         End Get
     End Property
 
@@ -116,7 +116,7 @@ Public Class GroundWallSketcher
         Yield ground
         Yield wallCalculator.GroundLevelLine.ToVdline(document, Color.Brown)
         ' The trailing spaces keep the right-justified label clear of the ground's right edge.
-        Dim text As New vdText(document, "Έδαφος   ", New Box({groundPolyline}).BottomRight.WithExtraY(0.2).TogPoint, 0.1)
+        Dim text As New vdText(document, "Έδαφος   ", New Global.VelmeMex.Geometry.Box({groundPolyline}).BottomRight.WithExtraY(0.2).TogPoint, 0.1)
         text.HorJustify = VdConstHorJust.VdTextHorRight
         text.PenColor.SystemColor = Color.Brown
         Yield text

@@ -102,12 +102,12 @@ Namespace Sketches
             Dim louvres_total_npc As Double = 0.0
 
             'Calculate line marked path for trimming
-            Dim VertexLinMark As New Generic.List(Of Vertex)
+            Dim VertexLinMark As New Generic.List(Of Global.VelmeMex.Geometry.Vertex)
             ' The trim mark is a horizontal line distBetwFirstAndLastRect - 5 = 25 units below the
             ' first row's corner, running b_max = 320 units to the right. Only the overhang shadow
             ' is trimmed against it; fins and louvres are drawn as calculated.
-            VertexLinMark.Add(New Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5), 0))
-            VertexLinMark.Add(New Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5).PolarRight(b_max), 0))
+            VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5), 0))
+            VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5).PolarRight(b_max), 0))
             Dim shadingPolygonRectMark As Polyline = New Polyline(VertexLinMark, False)
 
             'loop for 24 hours of the day
@@ -337,9 +337,9 @@ Namespace Sketches
             Dim louvres_total_npc As Double = 0.0
 
             'Calculate line marked path for trimming
-            Dim VertexLinMark As New Generic.List(Of Vertex)
-            VertexLinMark.Add(New Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5), 0))
-            VertexLinMark.Add(New Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5).PolarRight(b_max), 0))
+            Dim VertexLinMark As New Generic.List(Of Global.VelmeMex.Geometry.Vertex)
+            VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5), 0))
+            VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5).PolarRight(b_max), 0))
             Dim shadingPolygonRectMark As Polyline = New Polyline(VertexLinMark, False)
 
             'loop for 12 months of the year

@@ -95,10 +95,10 @@ Public Class Scene
         cameraPoint.z = mp.z + 5
         document.CommandAction.LookAt(cameraPoint, mp)
     End Sub
-    Private Function GetSurfacesTable() As Table
+    Private Function GetSurfacesTable() As Global.VelmeMex.Documents.Table
         ' There are eight column widths for the eight headers. Every row must add exactly eight
         ' cells, or the columns shift.
-        Dim t As Table = New Table(New List(Of Single) From {1, 2.5, 1, 3, 3, 3, 2, 1.5})
+        Dim t As Global.VelmeMex.Documents.Table = New Global.VelmeMex.Documents.Table(New List(Of Single) From {1, 2.5, 1, 3, 3, 3, 2, 1.5})
 
         t.AddCells(New String() {"α/α", "Δωμάτιο", "Label", "Τύπος", "Στοιχείο", "Επιφάνεια", "Επαφή", "Προσ/μός"})
 

@@ -22,14 +22,14 @@ Namespace Tools
         Implements ITool
 
 #Region " Declarations of events and variables "
-        Public Event Deactivate As ITool.DeactivateEventHandler
-        Public Event UndoableCommand As ITool.UndoableCommandEventHandler
-        Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler
+        Public Event Deactivate As ITool.DeactivateEventHandler Implements ITool.Deactivate
+        Public Event UndoableCommand As ITool.UndoableCommandEventHandler Implements ITool.UndoableCommand
+        Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 
         Private _vd As vdFramedControl
         Private document As vdDocument
         Private _Building As Building
-        Private _StatusLabel As Label
+        Private _StatusLabel As System.Windows.Forms.Label
         Private _MouseCursor As CursorType = CursorType.Quadratic
         Private _currentAction As ActionType = ActionType.DrawRectangle
         Private _ContextMenu As ContextMenuStrip
@@ -48,19 +48,19 @@ Namespace Tools
         ''' </summary>
         Private _Box As Box = Nothing
 
-        Public ReadOnly Property Name As String
+        Public ReadOnly Property Name As String Implements ITool.Name
             Get
                 Return "AnnotationTool"
             End Get
         End Property
 
-        Public ReadOnly Property ContextMenu As ContextMenuStrip
+        Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
             Get
                 Return _ContextMenu
             End Get
         End Property
 
-        Public ReadOnly Property Toolset As Toolset
+        Public ReadOnly Property Toolset As Toolset Implements ITool.Toolset
             Get
                 Return _Toolset
             End Get
@@ -81,7 +81,7 @@ Namespace Tools
             End Get
         End Property
 
-        Public ReadOnly Property CommandSet As List(Of String)
+        Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
             Get
                 Return New List(Of String)
             End Get
@@ -113,7 +113,7 @@ Namespace Tools
             End Get
         End Property
 
-        Public ReadOnly Property TypeOfElementsCreated As Type
+        Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
             Get
                 Return GetType(Annotation)
             End Get
@@ -122,7 +122,7 @@ Namespace Tools
 #End Region
 
 #Region " Constructor, Activator and DeActivator "
-        Public Sub New(vd As vdFramedControl, Building As Building, StatusLabel As Label)
+        Public Sub New(vd As vdFramedControl, Building As Building, StatusLabel As System.Windows.Forms.Label)
             _vd = vd
             document = vd.BaseControl.ActiveDocument
             _Building = Building
@@ -363,8 +363,8 @@ Namespace Tools
             If style = Annotation.Styles.RectangleSimple Then
                 Dim l As New Line(ArrowStartPoint, ArrowEndPoint)
                 Figures.Add(l.ToVdline(d, Color.Red))
-                Figures.Add(General.GetMarkPoint(l.FromPoint.TogPoint, d, Color.Red))
-                Figures.Add(General.GetMarkPoint(l.ToPoint.TogPoint, d, Color.Red))
+                Figures.Add(Global.VelmeMex.Drawings.General.GetMarkPoint(l.FromPoint.TogPoint, d, Color.Red))
+                Figures.Add(Global.VelmeMex.Drawings.General.GetMarkPoint(l.ToPoint.TogPoint, d, Color.Red))
             ElseIf style = Annotation.Styles.RectangleWithFilledArrow OrElse style = Annotation.Styles.RoundedRectangleWithFilledArrow Then
                 ' 9999 is a starting maximum, so a projection 9999 units or more away is never
                 ' chosen.
@@ -827,8 +827,8 @@ Namespace Tools
             If style = Annotation.Styles.RectangleSimple Then
                 Dim l As New Line(ArrowStartPoint, ArrowEndPoint)
                 Figures.Add(l.ToVdline(document, Color.Red))
-                Figures.Add(General.GetMarkPoint(l.FromPoint.TogPoint, document, Color.Red))
-                Figures.Add(General.GetMarkPoint(l.ToPoint.TogPoint, document, Color.Red))
+                Figures.Add(Global.VelmeMex.Drawings.General.GetMarkPoint(l.FromPoint.TogPoint, document, Color.Red))
+                Figures.Add(Global.VelmeMex.Drawings.General.GetMarkPoint(l.ToPoint.TogPoint, document, Color.Red))
             ElseIf style = Annotation.Styles.RectangleWithFilledArrow OrElse style = Annotation.Styles.RoundedRectangleWithFilledArrow Then
                 Dim minDist As Double = 9999
                 Dim minP As Point = Nothing

@@ -317,7 +317,7 @@ Partial Public Class ArrowTool
     ''' <summary>
     ''' Each call returns a new empty list, so adding to it has no effect.
     ''' </summary>
-    Public ReadOnly Property CommandSet As List(Of String)
+    Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
         Get
             Return New List(Of String)
         End Get
@@ -351,7 +351,7 @@ Partial Public Class ArrowTool
     ''' <summary>
     ''' This tool creates no elements of its own.
     ''' </summary>
-    Public ReadOnly Property TypeOfElementsCreated As Type
+    Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
         Get
             Return Nothing
         End Get

@@ -57,7 +57,7 @@ Namespace Tools
         Private document As vdDocument
         Private _vd As vdFramedControl
         Private _Building As Elements.Building
-        Private _StatusLabel As Label
+        Private _StatusLabel As System.Windows.Forms.Label
 
         Private _currentAction As ActionType = ActionType.None
         Private _currentActionParameters As String
@@ -85,7 +85,7 @@ Namespace Tools
         ''' The document is taken once, from the control's active document at construction. If a
         ''' different document becomes active later, this tool still uses the one it captured here.
         ''' </summary>
-        Sub New(vd As vdFramedControl, building As Elements.Building, statusLabel As Label, language As String, extraTools As IEditingTools, buildingModelToolset As Toolset)
+        Sub New(vd As vdFramedControl, building As Elements.Building, statusLabel As System.Windows.Forms.Label, language As String, extraTools As IEditingTools, buildingModelToolset As Toolset)
             _vd = vd
             document = vd.BaseControl.ActiveDocument
             _Building = building

@@ -61,7 +61,7 @@ Public Class BlockTool
 
 #Region "Events"
 
-   Public Event Deactivate(selectedElements As List(Of Element)) Implements ITool.Deactivate
+   Public Event Deactivate(selectedElements As List(Of Elements.Element)) Implements ITool.Deactivate
 
    Public Event UndoableCommand(c As Command) Implements ITool.UndoableCommand
    Public Event UpdateVisualisedToolset(t As Object, DeleteExisting As Boolean) Implements ITool.UpdateVisualisedToolset
@@ -194,9 +194,9 @@ Public Class BlockTool
       Dim blocks As List(Of Block) = GetBlocksFromDisk()
       For Each galleryBlock In blocks
          Dim bytes As Byte() = Convert.FromBase64String(galleryBlock.ThumbBase64)
-         Dim thumb As Image
+         Dim thumb As System.Drawing.Image
          Using ms = New MemoryStream(bytes)
-            thumb = Image.FromStream(ms)
+            thumb = System.Drawing.Image.FromStream(ms)
          End Using
          Dim item = New PopupGallery.GalleryItem(galleryBlock.guid.ToString, galleryBlock.Name, galleryBlock.Description, thumb, galleryBlock.Name, galleryBlock.Description)
          item.Tag = galleryBlock
@@ -246,7 +246,7 @@ Public Class BlockTool
       AddHandler _CMArrow.Click, AddressOf ArrowClick
    End Sub
 
-   Public Sub InitializePropertyGrid(proGrid As XPropertyGrid, Selection As List(Of Element)) Implements ITool.InitializePropertyGrid
+   Public Sub InitializePropertyGrid(proGrid As XPropertyGrid, Selection As List(Of Elements.Element)) Implements ITool.InitializePropertyGrid
    End Sub
 
    Private Sub SetCursor(newCursor As VelmeMex.Drawings.CursorType)
@@ -269,7 +269,7 @@ Public Class BlockTool
       _Building.OpeningTypes.ToList.ForEach(Sub(o) newBlock.Building.OpeningTypes.Add(o))
       _Building.ActiveFloor.Selection.ForEach(Sub(e) newBlock.Building.Elements.Add(e))
 
-      Dim blockImage As Image = GetBlockImage(newBlock, _extraTools)
+      Dim blockImage As System.Drawing.Image = GetBlockImage(newBlock, _extraTools)
 
       Dim blockDialog As New frmMakeBlock(blockImage, newBlock.Name, newBlock.Description)
       Dim res As DialogResult = blockDialog.ShowDialog()
@@ -447,12 +447,12 @@ Public Class BlockTool
    Public Sub PrefilterCommand(cmd As Undo.Command) Implements ITool.PrefilterCommand
    End Sub
 
-   Private Shared Function GetBlockImage(sourceBlock As Block, extraTools As IEditingTools) As Image
+   Private Shared Function GetBlockImage(sourceBlock As Block, extraTools As IEditingTools) As System.Drawing.Image
       Dim blockDoc = New Drawings.Document
       blockDoc.vdDoc.Background = Color.White
       ' Only Element entries are sketched. Anything else in the block's element list is left out
       ' of the thumbnail.
-      Dim elements As List(Of Element) = sourceBlock.Elements.OfType(Of Element).ToList()
+      Dim elements As List(Of Elements.Element) = sourceBlock.Elements.OfType(Of Elements.Element).ToList()
       For Each elem In elements
          Dim elementSketch = elem.GetSketch(blockDoc.vdDoc, False, Sketcher2D.SketchType.Normal, Nothing)
          If elementSketch Is Nothing Then
@@ -468,18 +468,18 @@ Public Class BlockTool
 
       ' The thumbnail is rendered at 50x50, and this same image is shown in the dialog and saved
       ' with the block.
-      Dim imageBlock As Image = Drawings.Export.DocumentToImage(blockDoc.vdDoc, 50, 50, False)
+      Dim imageBlock As System.Drawing.Image = Drawings.Export.DocumentToImage(blockDoc.vdDoc, 50, 50, False)
 
       Return imageBlock
    End Function
 
-   Public Shared Function GetThumbnailBase64(image As Image) As String
+   Public Shared Function GetThumbnailBase64(image As System.Drawing.Image) As String
       Dim blockThumbBytes As Byte() = ImageToByteArray(image)
       Dim blockThumbBase64 As String = Convert.ToBase64String(blockThumbBytes)
       Return blockThumbBase64
    End Function
 
-   Private Shared Function ImageToByteArray(img As Image) As Byte()
+   Private Shared Function ImageToByteArray(img As System.Drawing.Image) As Byte()
       Using ms = New MemoryStream()
          img.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
          Return ms.ToArray()

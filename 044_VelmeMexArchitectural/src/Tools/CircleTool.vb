@@ -20,7 +20,7 @@ Namespace Tools
     Private _vd As vdControls.vdFramedControl
     Private document As VectorDraw.Professional.vdObjects.vdDocument
     Private _Building As Elements.Building
-    Private _StatusLabel As Label
+    Private _StatusLabel As System.Windows.Forms.Label
     Private _MouseCursor As CursorType = CursorType.createArea
     Private _ContextMenu As ContextMenuStrip
     Private _CMArrow As ToolStripMenuItem
@@ -75,7 +75,7 @@ Namespace Tools
       End Get
     End Property
 
-    Public Sub New(vd As vdControls.vdFramedControl, Building As Elements.Building, StatusLabel As Label)
+    Public Sub New(vd As vdControls.vdFramedControl, Building As Elements.Building, StatusLabel As System.Windows.Forms.Label)
       _vd = vd
       document = vd.BaseControl.ActiveDocument
       _Building = Building

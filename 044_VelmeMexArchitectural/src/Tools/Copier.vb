@@ -48,7 +48,7 @@ Public NotInheritable Class Copier
             ' Rooms are kept in Building.Rooms and everything else in Building.Elements. Removal
             ' and paste both follow this split.
             If TypeOf (e) Is Room Then
-                uchanges.Add(UndoableChange.RemoveFromList(e, Building.Rooms))
+                uchanges.Add(UndoableChange.RemoveFromList(e, CType(Building.Rooms, IList)))
             Else
                 uchanges.Add(UndoableChange.RemoveFromList(e, Building.Elements))
             End If
@@ -240,7 +240,7 @@ Public NotInheritable Class Copier
                 uchanges.AddRange(extraTools.AddAugmentedObject(serEl))
             ElseIf TypeOf (serEl) Is Room Then
                 'Room
-                uchanges.Add(UndoableChange.AddToList(serEl, Building.Rooms))
+                uchanges.Add(UndoableChange.AddToList(serEl, CType(Building.Rooms, IList)))
             ElseIf TypeOf (serEl) Is Element Then
                 'Element
                 uchanges.Add(UndoableChange.AddToList(serEl, Building.Elements))

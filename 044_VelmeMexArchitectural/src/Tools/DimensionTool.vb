@@ -54,7 +54,7 @@ Class DimensionTool
 
     Private _MouseCursor As CursorType = VelmeMex.Drawings.CursorType.LeftPointer
 
-    Private _StatusLabel As Label
+    Private _StatusLabel As System.Windows.Forms.Label
 
     Private document As vdDocument
 
@@ -83,7 +83,7 @@ Class DimensionTool
 #End Region
 
 #Region "CONSTRUCTOR"
-    Public Sub New(ByVal vd As vdControls.vdFramedControl, ByVal building As Building, ByVal StatusLabel As Label, ByVal language As String, extraTools As IEditingTools)
+    Public Sub New(ByVal vd As vdControls.vdFramedControl, ByVal building As Building, ByVal StatusLabel As System.Windows.Forms.Label, ByVal language As String, extraTools As IEditingTools)
         Me._language = language
         Me._Building = building
         Me._vd = vd

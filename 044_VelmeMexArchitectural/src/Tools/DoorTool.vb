@@ -60,7 +60,7 @@ Namespace Tools
         Protected _DoorOpenPoint As Geometry.Point
 
         Private _FirstPoint As Geometry.Point
-        Private _StatusLabel As Label
+        Private _StatusLabel As System.Windows.Forms.Label
 
         Private document As VectorDraw.Professional.vdObjects.vdDocument
         Private _vd As vdFramedControl
@@ -153,7 +153,7 @@ Namespace Tools
         Private Sub InitializeToolset()
             _Toolset = New VelmeMex.WindowsForms.Toolsets.Toolset("DoorEditor")
 
-            Dim _Tab As New RibbonTab("TabModel", "Model")
+            Dim _Tab As New Global.VelmeMex.WindowsForms.Toolsets.RibbonTab("TabModel", "Model")
             _Toolset.Ribbon.Tabs.Add(_Tab)
 
             Dim OpeningTypeGrp As New VelmeMex.WindowsForms.Toolsets.RibbonGroup("GroupDoor", _Strings.LocalizedString("AddNewDoor"))
@@ -227,7 +227,7 @@ Namespace Tools
 
             Dim _Toolset As New VelmeMex.WindowsForms.Toolsets.Toolset("DoorEditor")
 
-            Dim _Tab As New RibbonTab("TabModel", "Model")
+            Dim _Tab As New Global.VelmeMex.WindowsForms.Toolsets.RibbonTab("TabModel", "Model")
             _Toolset.Ribbon.Tabs.Add(_Tab)
 
             Dim OpeningTypeGrp As New VelmeMex.WindowsForms.Toolsets.RibbonGroup("GroupEditDoor", Door.Name)
@@ -250,7 +250,7 @@ Namespace Tools
         Private Sub SetCursor(ByVal Cursor As CursorType)
             DocumentExtensions.SetCursor(_vd, Cursor)
         End Sub
-        Public Sub New(ByVal vd As vdFramedControl, ByVal building As Architectural.Elements.Building, ByVal StatusLabel As Label, ByVal units As Units, ByVal language As String,
+        Public Sub New(ByVal vd As vdFramedControl, ByVal building As Architectural.Elements.Building, ByVal StatusLabel As System.Windows.Forms.Label, ByVal units As Units, ByVal language As String,
                        ByVal ToolProperties As ToolProperties)
             _ToolProperties = ToolProperties
             _units = units

@@ -164,7 +164,7 @@ Public Class Generic
             ' Everything else, including any type derived from Room, is removed from
             ' building.Elements.
             If ElementToDelete.GetType = GetType(Elements.Room) Then
-                Changes.Add(UndoableChange.RemoveFromList(ElementToDelete, building.Rooms))
+                Changes.Add(UndoableChange.RemoveFromList(ElementToDelete, CType(building.Rooms, IList)))
             Else
                 Changes.Add(UndoableChange.RemoveFromList(ElementToDelete, building.Elements))
             End If

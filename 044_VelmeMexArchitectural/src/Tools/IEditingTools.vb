@@ -30,7 +30,7 @@ Namespace Tools
         Property Building As Architectural.Elements.Building
         Property VDControl As vdControls.vdFramedControl
         Property VDControl3D As VectorDraw.Professional.Control.VectorDrawBaseControl
-        Property StatusLabel As Label
+        Property StatusLabel As System.Windows.Forms.Label
         Property ToolTip As Architectural.UI.Tooltip
         Function GetSketch(d As VectorDraw.Professional.vdObjects.vdDocument, l As Architectural.Elements.Element, selected As Boolean, forFloor As Elements.Floor, Optional ByVal sketchType As Sketches.Sketcher2D.SketchType = Sketches.Sketcher2D.SketchType.Normal) As Architectural.Sketches.Sketch
         Function GetAnimationSketch(d As VectorDraw.Professional.vdObjects.vdDocument, l As Architectural.Elements.Element, ByVal linesLength As Double, ByVal constructionPercent As Double, ByVal transparency As Double, ByVal zOffset As Double) As Architectural.Sketches.Sketch

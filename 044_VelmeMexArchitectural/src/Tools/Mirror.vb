@@ -67,8 +67,8 @@ Public Class Mirror
         d.Add(GetType(Dimension), Function(e) GetMirrorDimensionChanges(e))
         d.Add(GetType(Text), Function(e) GetMirrorTextChanges(e))
         d.Add(GetType(Annotation), Function(e) GetMirrorAnnotationChanges(e))
-        d.Add(GetType(Rectangle), Function(e) GetMirrorRectangleChanges(e))
-        d.Add(GetType(Circle), Function(e) GetMirrorCircleChanges(e))
+        d.Add(GetType(Elements.Rectangle), Function(e) GetMirrorRectangleChanges(e))
+        d.Add(GetType(Elements.Circle), Function(e) GetMirrorCircleChanges(e))
         d.Add(GetType(Elements.PolylineElement), Function(e) GetMirrorPolylineChanges(e))
         d.Add(GetType(ThermalBridge), Function(e) GetMirrorThermalBridgeChanges(e))
 
@@ -191,7 +191,7 @@ Public Class Mirror
         Return xLine
     End Function
 
-    Private Function GetMirrorRectangleChanges(ByVal rectangle As Rectangle) As IEnumerable(Of UndoableChange)
+    Private Function GetMirrorRectangleChanges(ByVal rectangle As Elements.Rectangle) As IEnumerable(Of UndoableChange)
         ' Only BottomLeft is stored, so it is taken from the mirrored outline's bounds rather than
         ' by mirroring the old corner. Example: x 1..3 about x = 5 becomes x 7..9, so BottomLeft.x
         ' is 7, not the mirror of 1, which is 9.
@@ -201,7 +201,7 @@ Public Class Mirror
         Return poLine
     End Function
 
-    Private Function GetMirrorCircleChanges(ByVal circle As Circle) As IEnumerable(Of UndoableChange)
+    Private Function GetMirrorCircleChanges(ByVal circle As Elements.Circle) As IEnumerable(Of UndoableChange)
         ' Only the centre moves; a circle is symmetric about any axis.
         Return GeometryUtil.GetMirrorPointChanges(circle.Center, axis)
     End Function

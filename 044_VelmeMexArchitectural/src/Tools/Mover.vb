@@ -58,15 +58,15 @@ Public Class Mover
                     changes.AddRange(AnnotationTool.GetMoveChanges(FromPoint, ToPoint, e))
                 Case TypeOf e Is Elements.PolylineElement
                     changes.AddRange(PolylineTool.GetMoveChanges(FromPoint, ToPoint, e))
-                Case TypeOf e Is Circle
+                Case TypeOf e Is Elements.Circle
                     changes.AddRange(CircleTool.GetMoveChanges(FromPoint, ToPoint, e))
-                Case TypeOf e Is Rectangle
+                Case TypeOf e Is Elements.Rectangle
                     changes.AddRange(RectangleTool.GetMoveChanges(FromPoint, ToPoint, e))
                 Case TypeOf e Is Room
                     changes.AddRange(RoomTool.GetMoveChanges(FromPoint, ToPoint, e))
                 Case TypeOf e Is Slab
                     changes.AddRange(SlabTool.GetMoveChanges(FromPoint, ToPoint, e))
-                Case TypeOf e Is Rectangle
+                Case TypeOf e Is Elements.Rectangle
                     changes.AddRange(RectangleTool.GetMoveChanges(FromPoint, ToPoint, e))
                 Case TypeOf e Is Roof
                     changes.AddRange(RoofTool.GetMovePointChanges(FromPoint, ToPoint, e))

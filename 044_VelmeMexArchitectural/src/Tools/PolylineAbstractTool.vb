@@ -19,14 +19,14 @@ Imports VelmeMex.Architectural.Tools
 Namespace Tools
 Public MustInherit Class PolylineAbstractTool : Implements ITool
 
-    Public Event Deactivate As ITool.DeactivateEventHandler
-    Public Event UndoableCommand As ITool.UndoableCommandEventHandler
-    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler
+    Public Event Deactivate As ITool.DeactivateEventHandler Implements ITool.Deactivate
+    Public Event UndoableCommand As ITool.UndoableCommandEventHandler Implements ITool.UndoableCommand
+    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 
     Protected _vd As VBase.VectorDrawBaseControl
     Public document As VDb.vdDocument
     Public ReadOnly Building As Building
-    Protected _StatusLabel As Label
+    Protected _StatusLabel As System.Windows.Forms.Label
     Protected _MouseCursor As CursorType = CursorType.InvisibleCursor
     Protected _Strings As LocalizedStrings
     Protected MyToolset As Toolset
@@ -45,6 +45,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
 
     Protected actionDrawFigures As New List(Of Vdraw.vdPrimaries.vdFigure)
 
+    Public MustOverride ReadOnly Property Name As String Implements ITool.Name
     Public MustOverride Sub InitializePropertyGrid(proGrid As WindowsForms.XPropertyGrid, Selection As List(Of Element)) Implements ITool.InitializePropertyGrid
 
     Protected Sub RaiseDeactivateEvent()
@@ -62,12 +63,12 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
             Return document.ActiveLayOut.PixelSize
         End Get
     End Property
-    Public ReadOnly Property ContextMenu As ContextMenuStrip
+    Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
         Get
             Return Nothing
         End Get
     End Property
-    Public ReadOnly Property Toolset As Toolset
+    Public ReadOnly Property Toolset As Toolset Implements ITool.Toolset
         Get
             Return MyToolset
         End Get
@@ -77,7 +78,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
             Return Util.IsInViewAction(document)
         End Get
     End Property
-    Public ReadOnly Property CommandSet As List(Of String)
+    Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
         Get
             Dim ret As New List(Of String)
             ' Keys are lower-cased, and one level of popup submenus is included, so commands can
@@ -98,7 +99,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
     End Sub
     Public Sub New(vd As VBase.VectorDrawBaseControl,
                    building As Building,
-                   statusLabel As Label,
+                   statusLabel As System.Windows.Forms.Label,
                    Optional initializeToolset As Boolean = True, Optional initializeContextMenu As Boolean = True)
 
         _vd = vd
@@ -683,7 +684,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
 
     End Sub
 
-    Public Overridable ReadOnly Property TypeOfElementsCreated As Type
+    Public Overridable ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
         Get
             Return Nothing
         End Get

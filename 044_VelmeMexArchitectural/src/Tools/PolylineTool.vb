@@ -76,7 +76,7 @@ Namespace Tools
 
 #Region "Constructor"
 
-        Public Sub New(vd As VectorDraw.Professional.Control.VectorDrawBaseControl, building As Building, StatusLabel As Label)
+        Public Sub New(vd As VectorDraw.Professional.Control.VectorDrawBaseControl, building As Building, StatusLabel As System.Windows.Forms.Label)
             MyBase.New(vd, building, StatusLabel, True, True)
         End Sub
 
@@ -271,7 +271,7 @@ Namespace Tools
         ''' Builds a temporary red polyline outside the document's entity list. It must branch
         ''' exactly like GetMoveChanges, so that the preview matches the committed move.
         ''' </summary>
-        Public Shared Function GetPreview(vd As VectorDraw.Professional.vdControls.vdFramedControl, DownPoint As Elements.aPoint, CurrentPoint As Elements.aPoint, Pline As PolylineElement, MovingGrip As Boolean) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Public Shared Function GetPreview(vd As Global.vdControls.vdFramedControl, DownPoint As Elements.aPoint, CurrentPoint As Elements.aPoint, Pline As PolylineElement, MovingGrip As Boolean) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Dim lret As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Dim q As New VectorDraw.Professional.vdFigures.vdPolyline
             q.SetUnRegisterDocument(vd.BaseControl.ActiveDocument)

@@ -29,16 +29,16 @@ Imports VelmeMex.Architectural.UI
 Namespace Tools
 Public Class RectangleTool : Implements ITool
 
-    Public Event Deactivate As ITool.DeactivateEventHandler
+    Public Event Deactivate As ITool.DeactivateEventHandler Implements ITool.Deactivate
 
-    Public Event UndoableCommand As ITool.UndoableCommandEventHandler
+    Public Event UndoableCommand As ITool.UndoableCommandEventHandler Implements ITool.UndoableCommand
 
-    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler
+    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 
     Private _vd As vdFramedControl
     Private document As vdDocument
     Private _Building As Building
-    Private _StatusLabel As Label
+    Private _StatusLabel As System.Windows.Forms.Label
     Private _MouseCursor As CursorType = CursorType.Pencil
 
     Private _ContextMenu As ContextMenuStrip
@@ -53,25 +53,25 @@ Public Class RectangleTool : Implements ITool
 
     Private _frmHatches As frmSelectLibHatch
 
-    Public ReadOnly Property Name As String
+    Public ReadOnly Property Name As String Implements ITool.Name
         Get
             Return "RectangleTool"
         End Get
     End Property
 
-    Public ReadOnly Property ContextMenu As ContextMenuStrip
+    Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
         Get
             Return _ContextMenu
         End Get
     End Property
 
-    Public ReadOnly Property Toolset As Toolset
+    Public ReadOnly Property Toolset As Toolset Implements ITool.Toolset
         Get
             Return _Toolset
         End Get
     End Property
 
-    Public Function SelectedToolset(pline As Rectangle) As Toolset
+    Public Function SelectedToolset(pline As Elements.Rectangle) As Toolset
         Dim ret As New Toolset("RectangleTool")
         Dim RibbonTabModel As New RibbonTab("TabModel", "Model", "", True)
 
@@ -87,7 +87,7 @@ Public Class RectangleTool : Implements ITool
         End Get
     End Property
 
-    Public ReadOnly Property CommandSet As List(Of String)
+    Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
         Get
             Dim ret As New List(Of String)
 
@@ -96,7 +96,7 @@ Public Class RectangleTool : Implements ITool
         End Get
     End Property
 
-    Public Sub New(vd As vdFramedControl, Building As Building, StatusLabel As Label)
+    Public Sub New(vd As vdFramedControl, Building As Building, StatusLabel As System.Windows.Forms.Label)
         _vd = vd
         document = vd.BaseControl.ActiveDocument
         _Building = Building
@@ -192,7 +192,7 @@ Public Class RectangleTool : Implements ITool
         ' Only the five listed line types can be chosen, with no free text.
         Prop.ComboBoxStyle = ComboBoxStyle.DropDownList
         Prop.ComboBoxItems.Clear()
-        For Each el In General.LineTypesImages({"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
+        For Each el In Global.VelmeMex.Drawings.General.LineTypesImages({"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
             Prop.ComboBoxItems.Add(New XComboItem(el.Key, el.Key, el.Value))
         Next
         Prop = Nothing
@@ -200,7 +200,7 @@ Public Class RectangleTool : Implements ITool
 
     End Sub
 
-    Public Function PropertyGridButtonClicked(pg As XPropertyGrid, propertyPath As String, rt As Rectangle) As List(Of UndoableChange)
+    Public Function PropertyGridButtonClicked(pg As XPropertyGrid, propertyPath As String, rt As Elements.Rectangle) As List(Of UndoableChange)
 
         Dim ret As New List(Of UndoableChange)
 
@@ -276,11 +276,11 @@ Public Class RectangleTool : Implements ITool
 
     End Function
 
-    Public Shared Function GetMovePreview(vd As vdFramedControl, DownPoint As aPoint, CurrentPoint As aPoint, Rectangle As Rectangle) As List(Of vdFigure)
+    Public Shared Function GetMovePreview(vd As vdFramedControl, DownPoint As aPoint, CurrentPoint As aPoint, Rectangle As Elements.Rectangle) As List(Of vdFigure)
 
         Dim ret As New List(Of vdFigure)
 
-        Dim bx As New Box(Rectangle.BoundingBox)
+        Dim bx As New Global.VelmeMex.Geometry.Box(Rectangle.BoundingBox)
         ' The move preview applies the grip type of the point where the drag started.
         bx.Modify(DownPoint.Type, CurrentPoint)
         ret.Add(bx.ToPolyline.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Blue, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed))
@@ -289,11 +289,11 @@ Public Class RectangleTool : Implements ITool
 
     End Function
 
-    Public Shared Function GetMoveChanges(FromPoint As aPoint, ToPoint As aPoint, Rectangle As Rectangle) As List(Of UndoableChange)
+    Public Shared Function GetMoveChanges(FromPoint As aPoint, ToPoint As aPoint, Rectangle As Elements.Rectangle) As List(Of UndoableChange)
 
         Dim ret As New List(Of UndoableChange)
 
-        Dim bx As New Box(Rectangle.BoundingBox)
+        Dim bx As New Global.VelmeMex.Geometry.Box(Rectangle.BoundingBox)
 
         ' Dragging a grip resizes the box by that grip's type. Any other point moves the whole box
         ' unchanged in size.
@@ -368,7 +368,7 @@ Public Class RectangleTool : Implements ITool
         ' grid mark and status text are shown.
         If _Points.Count <> 1 Then Return ret
 
-        Dim bx As New Box
+        Dim bx As New Global.VelmeMex.Geometry.Box
         bx.ExpandToInclude({_Points(0), CurrentPoint})
 
         Dim pl As vdPolyline = bx.ToPolyline.ToVdPolyline(document, Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Open)
@@ -445,13 +445,13 @@ Public Class RectangleTool : Implements ITool
 
         ' The default name uses the count of existing rectangles. With 3 already present, the new
         ' one is "Rectangle 3".
-        Dim RectangleCount As Integer = _Building.CountElements({GetType(Rectangle)})
-        Dim bx As New Box
+        Dim RectangleCount As Integer = _Building.CountElements({GetType(Elements.Rectangle)})
+        Dim bx As New Global.VelmeMex.Geometry.Box
         ' BottomLeft, Width and Height come from the box spanning both clicks, not from the first
         ' click.
         bx.ExpandToInclude(points)
 
-        Dim rt As New Rectangle("Rectangle " & RectangleCount.ToString, bx.BottomLeft, bx.Width, bx.Height, System.Drawing.Color.Black, 0, _Building.ActiveFloor)
+        Dim rt As New Elements.Rectangle("Rectangle " & RectangleCount.ToString, bx.BottomLeft, bx.Width, bx.Height, System.Drawing.Color.Black, 0, _Building.ActiveFloor)
         Dim undoList As New List(Of UndoableChange) From {
             UndoableChange.AddToList(rt, _Building.Elements)
         }
@@ -508,7 +508,7 @@ Public Class RectangleTool : Implements ITool
 
     End Sub
 
-    Public ReadOnly Property TypeOfElementsCreated As Type
+    Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
         Get
             Return GetType(VelmeMex.Architectural.Elements.Rectangle)
         End Get

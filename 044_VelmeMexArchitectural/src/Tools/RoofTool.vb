@@ -31,10 +31,10 @@ Public Class RoofTool
     Implements IToolWithConstructionTypesGallery
     Friend building As Building
     Dim WithEvents _toolset As RoofToolset
-    Public Event UndoableCommand As ITool.UndoableCommandEventHandler
+    Public Event UndoableCommand As ITool.UndoableCommandEventHandler Implements ITool.UndoableCommand
     Dim _SnapPoints As New List(Of aPoint)
     Friend vd As VectorDraw.Professional.Control.VectorDrawBaseControl
-    Dim statusLabel As Label
+    Dim statusLabel As System.Windows.Forms.Label
 
     Friend ReadOnly strings As Dictionary(Of String, String)
 
@@ -44,11 +44,11 @@ Public Class RoofTool
     Dim handlers() As RoofTypeHandler
 
     Dim extraTools As IEditingTools
-    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler
+    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 
-    Public Event Deactivate As ITool.DeactivateEventHandler
+    Public Event Deactivate As ITool.DeactivateEventHandler Implements ITool.Deactivate
 
-    Public Sub New(ByVal vd As VectorDraw.Professional.Control.VectorDrawBaseControl, ByVal building As Building, ByVal statusLabel As Label, ByVal extraTools As IEditingTools)
+    Public Sub New(ByVal vd As VectorDraw.Professional.Control.VectorDrawBaseControl, ByVal building As Building, ByVal statusLabel As System.Windows.Forms.Label, ByVal extraTools As IEditingTools)
         Me.vd = vd
         Me.building = building
         strings = (New LocalizedStrings("Architectural\RoofTool_" & Application.Current.Language)).StringsDictionary
@@ -91,7 +91,7 @@ Public Class RoofTool
 
     End Sub
 
-    Public ReadOnly Property Name As String
+    Public ReadOnly Property Name As String Implements ITool.Name
         Get
             Return Me.GetType.Name
         End Get
@@ -286,13 +286,13 @@ Public Class RoofTool
         End Get
     End Property
 
-    Public ReadOnly Property CommandSet() As List(Of String)
+    Public ReadOnly Property CommandSet() As List(Of String) Implements ITool.CommandSet
         Get
             Return New List(Of String)
         End Get
     End Property
 
-    Public ReadOnly Property TypeOfElementsCreated As Type
+    Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
         Get
             Return GetType(Roof)
         End Get
@@ -504,13 +504,13 @@ Public Class RoofTool
 
     End Sub
 
-    Public ReadOnly Property ContextMenu As ContextMenuStrip
+    Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
         Get
             Return _contextMenu
         End Get
     End Property
 
-    Public ReadOnly Property Toolset As Toolset
+    Public ReadOnly Property Toolset As Toolset Implements ITool.Toolset
         Get
             Return _toolset
         End Get

@@ -647,7 +647,7 @@ Namespace Tools
 
                         Dim vdPolylineFill = possibleRoom.A.ToVdPolyline(document, , , Polyline.ClosedFlagArgument.Closed)
                         vdPolylineFill.HatchProperties = New vdHatchProperties(VdConstFill.VdFillModeSolid)
-                        vdPolylineFill.HatchProperties.FillColor.AlphaBlending = General.TransparencyToAlpha(CDbl(CType(Toolset.GetTool("RoomTransparency"), WindowsForms.Toolsets.NumericUpDown).Value))
+                        vdPolylineFill.HatchProperties.FillColor.AlphaBlending = Global.VelmeMex.Drawings.General.TransparencyToAlpha(CDbl(CType(Toolset.GetTool("RoomTransparency"), WindowsForms.Toolsets.NumericUpDown).Value))
                         vdPolylineFill.HatchProperties.FillColor.SystemColor = CType(Toolset.GetTool("RoomColor"), PopupColorPicker).SelectedColor
                         l.Add(vdPolylineFill)
 

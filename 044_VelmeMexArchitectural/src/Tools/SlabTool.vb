@@ -37,7 +37,7 @@ Namespace Tools
         Dim _Building As Building
         Dim arrowTool As ArrowTool
 
-        Public Sub New(ByVal vd As VectorDrawBaseControl, building As Building, statusLabel As Label)
+        Public Sub New(ByVal vd As VectorDrawBaseControl, building As Building, statusLabel As System.Windows.Forms.Label)
             MyBase.New(vd, building, statusLabel, False, True)
             _Building = building
             MyToolset = New SlabToolset(_Building)
@@ -567,7 +567,7 @@ Namespace Tools
                 ' The current point is projected onto every outline segment and then onto every
                 ' ground-contact segment. The last segment within range wins. OnWallLine records
                 ' which kind was hit: "left" for the outline, "right" for a ground contact.
-                For Each l In s.OuterPolyline.LineSegments
+                For Each l As Geometry.Line In s.OuterPolyline.LineSegments
                     Dim p = currentPoint.GetProjection(l, False)
                     If p IsNot Nothing AndAlso p.Distance2D(currentPoint) < offset Then
                         currentPoint.X = p.X
@@ -577,7 +577,7 @@ Namespace Tools
                     End If
                 Next
                 For Each h In s.GroundContacts
-                    For Each l In h.LineSegments
+                    For Each l As Geometry.Line In h.LineSegments
                         Dim p = currentPoint.GetProjection(l, False)
                         If p IsNot Nothing AndAlso p.Distance2D(currentPoint) < offset Then
                             currentPoint.X = p.X
@@ -677,7 +677,7 @@ Namespace Tools
             ' "Floor_5".
             LastAddedSlab = New Slab(slabname + CStr(Building.CountElements(GetType(Slab)) + 1), SlabToolset.SelectedConstructionType, SlabToolset.Elevation, Floor)
             For Each p In _Points
-                LastAddedSlab.OuterPolyline.Vertexes.Add(New Vertex(p.X, p.Y, SlabToolset.Elevation))
+                LastAddedSlab.OuterPolyline.Vertexes.Add(New Global.VelmeMex.Geometry.Vertex(p.X, p.Y, SlabToolset.Elevation))
             Next
             ' UpdateGeometry runs after the outline is closed and before the overlap test, which
             ' relies on BoundingBox and Thickness.

@@ -189,7 +189,7 @@ Namespace Tools
 		Public Sub MouseUp(e As Windows.Forms.MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseUp
 
             ' Only a left click places a diagram. Clicks made during a view action are ignored.
-            If e.Button <> MouseButtons.Left Then Exit Sub
+            If e.Button <> System.Windows.Forms.MouseButtons.Left Then Exit Sub
             If ViewAction Then Exit Sub
             Dim act As ActionManager = document.ActiveLayOut.ActiveAction
 			Dim CurrentPoint As aPoint = GetCurrentPoint(act)

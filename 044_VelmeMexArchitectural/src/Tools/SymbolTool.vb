@@ -39,7 +39,7 @@ Public Class SymbolTool : Implements ITool
   Private _vd As vdFramedControl
   Private document As vdDocument
   Private _building As Building
-  Private _StatusLabel As Label
+  Private _StatusLabel As System.Windows.Forms.Label
   Private _ActionFigures As List(Of vdFigure) = New List(Of vdFigure)
   Private _Walls As List(Of Elements.Wall) = New List(Of Elements.Wall)
   Private _Rooms As List(Of Elements.Room) = New List(Of Elements.Room)
@@ -54,7 +54,7 @@ Public Class SymbolTool : Implements ITool
 
 
 #Region "Constructor"
-  Public Sub New(vd As vdFramedControl, building As Building, StatusLabel As Label)
+  Public Sub New(vd As vdFramedControl, building As Building, StatusLabel As System.Windows.Forms.Label)
     _building = building
     _vd = vd
     document = vd.BaseControl.ActiveDocument

@@ -40,7 +40,7 @@ Namespace Tools
         Private _vd As vdControls.vdFramedControl
         Private document As vdo.vdDocument
         Private _Building As Elements.Building
-        Private _StatusLabel As Label
+        Private _StatusLabel As System.Windows.Forms.Label
         Private _MouseCursor As CursorType = CursorType.Arrow
         Private _currentAction As ActionType = ActionType.None
         Private _language As String
@@ -56,7 +56,7 @@ Namespace Tools
 
         Private _Strings As LocalizedStrings
 
-        Public Sub New(ByVal vd As vdControls.vdFramedControl, ByVal Building As Elements.Building, StatusLabel As Label, ByVal Language As String)
+        Public Sub New(ByVal vd As vdControls.vdFramedControl, ByVal Building As Elements.Building, StatusLabel As System.Windows.Forms.Label, ByVal Language As String)
             _vd = vd
             document = vd.BaseControl.ActiveDocument
             _Building = Building
@@ -91,7 +91,7 @@ Namespace Tools
         End Sub
 
         Private _Toolset As Toolset
-        Public ReadOnly Property Toolset As Toolset
+        Public ReadOnly Property Toolset As Toolset Implements ITool.Toolset
             Get
                 Return _Toolset
             End Get
@@ -238,14 +238,14 @@ Namespace Tools
             End If
         End Sub
 
-        Public ReadOnly Property CommandSet As List(Of String)
+        Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
             Get
                 Dim lCommandSet As List(Of String) = New List(Of String)
                 Return lCommandSet
             End Get
         End Property
 
-        Public ReadOnly Property TypeOfElementsCreated As Type
+        Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
             Get
                 Return GetType(Elements.Text)
             End Get
@@ -369,9 +369,9 @@ Namespace Tools
 
 #Region "Implementing ITool"
 
-        Public Event Deactivate As ITool.DeactivateEventHandler
-        Public Event UndoableCommand As ITool.UndoableCommandEventHandler
-        Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler
+        Public Event Deactivate As ITool.DeactivateEventHandler Implements ITool.Deactivate
+        Public Event UndoableCommand As ITool.UndoableCommandEventHandler Implements ITool.UndoableCommand
+        Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 
         Public Sub PrefilterCommand(cmd As Command) Implements ITool.PrefilterCommand
         End Sub
@@ -384,7 +384,7 @@ Namespace Tools
 
         End Sub
 
-        ReadOnly Property Name As String
+        ReadOnly Property Name As String Implements ITool.Name
             Get
                 Return "TextTool"
             End Get
@@ -393,7 +393,7 @@ Namespace Tools
         ''' <summary>
         ''' The right-click menu is shown directly from MouseUp, not through this property.
         ''' </summary>
-        ReadOnly Property ContextMenu As ContextMenuStrip
+        ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
             Get
                 Return Nothing
             End Get

@@ -15,16 +15,16 @@ Namespace Tools
             Me._wall = wall
             Initialize(wall)
         End Sub
-        Private _rectangle As Box
-        Private _extendsBox As Box
+        Private _rectangle As Global.VelmeMex.Geometry.Box
+        Private _extendsBox As Global.VelmeMex.Geometry.Box
         Private Sub Initialize(sourceWall As Wall)
             ' Wall-local frame: X runs from 0 to the wall length, Y is absolute elevation from the
             ' wall base to its top. This lets ground elevations be used directly as Y.
-            _rectangle = New Box(sourceWall.Floor.Elevation + sourceWall.Elevation + sourceWall.Height, sourceWall.Floor.Elevation + sourceWall.Elevation, 0, sourceWall.Length)
+            _rectangle = New Global.VelmeMex.Geometry.Box(sourceWall.Floor.Elevation + sourceWall.Elevation + sourceWall.Height, sourceWall.Floor.Elevation + sourceWall.Elevation, 0, sourceWall.Length)
             Dim startPoint As Point = _rectangle.BottomLeft.WithX(-SidesMargin).WithY(-3.5)
             ' The box is built once, so changing SidesMargin after construction has no effect on
             ' it or on GroundLevelLine.
-            _extendsBox = New Box(startPoint, sourceWall.Length + SidesMargin * 2, sourceWall.Height + 4)
+            _extendsBox = New Global.VelmeMex.Geometry.Box(startPoint, sourceWall.Length + SidesMargin * 2, sourceWall.Height + 4)
         End Sub
         ''' <summary>
         ''' Ground line through the two end levels, stretched past the wall ends to the sides of
@@ -40,7 +40,7 @@ Namespace Tools
                 Return New Line(left, right)
             End Get
         End Property
-        Public ReadOnly Property Rectangle As Box
+        Public ReadOnly Property Rectangle As Global.VelmeMex.Geometry.Box
             Get
                 Return _rectangle
             End Get

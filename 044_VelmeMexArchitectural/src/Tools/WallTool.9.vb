@@ -39,7 +39,7 @@ Namespace Tools
 
 
 #Region "ITool implementation"
-        Public ReadOnly Property CommandSet As List(Of String)
+        Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
             Get
                 ' A new list is built on each access.
                 Return New List(Of String) From {"EditCompositeWallSettings",
@@ -70,7 +70,7 @@ Namespace Tools
 
         End Sub
 
-        Public ReadOnly Property TypeOfElementsCreated As Type
+        Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
             Get
                 Return GetType(Wall)
             End Get
@@ -99,7 +99,7 @@ Namespace Tools
             Me.concretePercentageConstructionType = concreteConstructionType
             Dim newWalls As New List(Of Wall)
             With polyline
-                For Each l In .LineSegments
+                For Each l As Geometry.Line In .LineSegments
                     ' _Points is refilled for each segment with only that segment's two endpoints
                     ' before its wall command is built.
                     _Points.Clear()

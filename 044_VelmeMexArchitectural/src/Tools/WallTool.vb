@@ -26,7 +26,7 @@ Namespace Tools
         Dim _language As String
         Dim _units As Units
         Dim _MouseCursor As Drawings.CursorType = Drawings.CursorType.Pick_Custom
-        Dim _StatusLabel As Label
+        Dim _StatusLabel As System.Windows.Forms.Label
         Private document As VectorDraw.Professional.vdObjects.vdDocument
         Dim _vd As vdControls.vdFramedControl
         Private _Points As List(Of VelmeMex.Architectural.Elements.aPoint)
@@ -84,7 +84,7 @@ Namespace Tools
                 Return _Building.DefaultValues.WallConstructionType.Thickness
             End Get
         End Property
-        Public Sub New(vd As vdControls.vdFramedControl, building As Building, statusLabel As Label, units As Units, language As String, toolProperties As ToolProperties)
+        Public Sub New(vd As vdControls.vdFramedControl, building As Building, statusLabel As System.Windows.Forms.Label, units As Units, language As String, toolProperties As ToolProperties)
             _ToolProperties = toolProperties
             _units = units
             _language = language

@@ -25,29 +25,29 @@ Public Class Zoomer
 	Private _Point1 As aPoint
 	Private _vd As vdControls.vdFramedControl
 	Private document As vdDocument
-	Private _StatusLabel As Label
+	Private _StatusLabel As System.Windows.Forms.Label
 	Private _MouseCursor As Drawings.CursorType = CursorType.Crosshair
 	Private _currentAction As ActionType = ActionType.None
 	Private _Strings As LocalizedStrings
 	Private _language As String
 
-	Public Event Deactivate As ITool.DeactivateEventHandler
-	Public Event UndoableCommand As ITool.UndoableCommandEventHandler
-	Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler
+	Public Event Deactivate As ITool.DeactivateEventHandler Implements ITool.Deactivate
+	Public Event UndoableCommand As ITool.UndoableCommandEventHandler Implements ITool.UndoableCommand
+	Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 
-	Public Overloads ReadOnly Property Name As String
+	Public Overloads ReadOnly Property Name As String Implements ITool.Name
 		Get
 			Return "ZoomTool"
 		End Get
 	End Property
 
-	Public ReadOnly Property ContextMenu As ContextMenuStrip
+	Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
 		Get
 			Return Nothing
 		End Get
 	End Property
 
-	Public ReadOnly Property Toolset As Toolset
+	Public ReadOnly Property Toolset As Toolset Implements ITool.Toolset
 		Get
 			' A Static local in an instance property is kept per instance, so each Zoomer builds
 			' its toolset once, on first access.
@@ -78,7 +78,7 @@ Public Class Zoomer
 		ZoomIn
 	End Enum
 
-	Public Sub New(vd As vdControls.vdFramedControl, StatusLabel As Label, language As String)
+	Public Sub New(vd As vdControls.vdFramedControl, StatusLabel As System.Windows.Forms.Label, language As String)
 		_vd = vd
 		document = vd.BaseControl.ActiveDocument
 		_StatusLabel = StatusLabel
@@ -265,7 +265,7 @@ Public Class Zoomer
 	Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements ITool.UpdateMyToolset
 	End Sub
 
-	Public ReadOnly Property CommandSet As System.Collections.Generic.List(Of String)
+	Public ReadOnly Property CommandSet As System.Collections.Generic.List(Of String) Implements ITool.CommandSet
 		Get
 			Return New List(Of String)
 		End Get
@@ -281,7 +281,7 @@ Public Class Zoomer
 	End Sub
 
 
-	Public ReadOnly Property TypeOfElementsCreated As Type
+	Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
 		Get
 			Return Nothing
 		End Get

@@ -261,7 +261,7 @@ Public Class Animator
                 p = p.GetShrinked(State.DrawnLinesLength / 25 * 100)
             End If
             Dim v As vdPolyline = p.ToVdPolyline(Document.vdDoc, r.Color, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, r.Color, False, "", Nothing)
-            For Each pt As Vertex In v.VertexList
+            For Each pt As Global.VectorDraw.Geometry.Vertex In v.VertexList
                 ' Flattens the outline onto the floor elevation.
                 pt.z = r.Floor.Elevation
             Next

@@ -274,12 +274,12 @@ Partial Public NotInheritable Class Editor2D
                         Case TypeOf p Is Polyline
                             Dim PolylineTool As Tools.PolylineTool = CType(GetTool("PolylineTool"), Tools.PolylineTool)
                             propertyChanges.AddRange(PolylineTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, Polyline)))
-                        Case TypeOf p Is Rectangle
+                        Case TypeOf p Is Elements.Rectangle
                             Dim RectangleTool As Tools.RectangleTool = CType(GetTool("RectangleTool"), Tools.RectangleTool)
-                            propertyChanges.AddRange(RectangleTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, Rectangle)))
-                        Case TypeOf p Is Circle
+                            propertyChanges.AddRange(RectangleTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, Elements.Rectangle)))
+                        Case TypeOf p Is Elements.Circle
                             Dim CircleTool As Tools.CircleTool = CType(GetTool("CircleTool"), Tools.CircleTool)
-                            propertyChanges.AddRange(CircleTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, Circle)))
+                            propertyChanges.AddRange(CircleTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, Elements.Circle)))
                         Case TypeOf p Is Roof
                             Dim RoofTool As Tools.RoofTool = CType(GetTool("RoofTool"), Tools.RoofTool)
                             propertyChanges.AddRange(RoofTool.PropertyGridButtonClicked(propertyData.Path, CType(p, Roof)))

@@ -139,10 +139,10 @@ Namespace UI
             cmbSnapGrid.ButtonGroup = "SnapButtonGroup2"
             ' Values are grid steps in metres, and the labels must agree with them. For example,
             ' 0.1 is shown as "10cm" and 0.01 as "1cm".
-            cmbSnapGrid.Items.Add(New ComboboxItem(1, "1m", ""))
-            cmbSnapGrid.Items.Add(New ComboboxItem(0.5, "50cm", ""))
-            cmbSnapGrid.Items.Add(New ComboboxItem(0.1, "10cm", ""))
-            cmbSnapGrid.Items.Add(New ComboboxItem(0.01, "1cm", ""))
+            cmbSnapGrid.Items.Add(New Global.VelmeMex.WindowsForms.Toolsets.ComboboxItem(1, "1m", ""))
+            cmbSnapGrid.Items.Add(New Global.VelmeMex.WindowsForms.Toolsets.ComboboxItem(0.5, "50cm", ""))
+            cmbSnapGrid.Items.Add(New Global.VelmeMex.WindowsForms.Toolsets.ComboboxItem(0.1, "10cm", ""))
+            cmbSnapGrid.Items.Add(New Global.VelmeMex.WindowsForms.Toolsets.ComboboxItem(0.01, "1cm", ""))
             ' This is only enabled if grid snapping is on when the ribbon is built. Nothing here
             ' changes it when SnapToGrid is toggled later.
             cmbSnapGrid.Enabled = _Building.SnapSettings.SnapToGrid

@@ -114,7 +114,7 @@ Namespace UI
         ''' </summary>
         Private Function GetArchToolsGroup() As VelmeMex.WindowsForms.Toolsets.RibbonGroup
 
-            Dim ArchToolsGroup As New RibbonGroup("GroupArchTools", _Strings.LocalizedString("Building"))
+            Dim ArchToolsGroup As New Global.VelmeMex.WindowsForms.Toolsets.RibbonGroup("GroupArchTools", _Strings.LocalizedString("Building"))
 
             ArchToolsGroup.AddTool(New StateButton("WallTool", "", _Strings.LocalizedString("Wall"), "Architectural\wall_16.png", "Architectural\wall_16.png",
                                                    Tool.ToolSize.Small, "", Nothing, False))
@@ -145,7 +145,7 @@ Namespace UI
             ArchToolsGroup.AddTool(New StateButton("SymbolTool", "", _Strings.LocalizedString("Symbol"), "Architectural\symbol_16.png", "Architectural\symbol_16.png",
                                                    Tool.ToolSize.Small, "", Nothing, False))
 
-            ArchToolsGroup.ToolsLayoutDirection = RibbonGroup.LayoutDirection.Vertical
+            ArchToolsGroup.ToolsLayoutDirection = Global.VelmeMex.WindowsForms.Toolsets.RibbonGroup.LayoutDirection.Vertical
 
             Return ArchToolsGroup
         End Function
@@ -156,7 +156,7 @@ Namespace UI
         ''' </summary>
         Private Function GetViewGroup() As VelmeMex.WindowsForms.Toolsets.RibbonGroup
 
-            Dim ViewGroup As New RibbonGroup("GroupView2D", "")
+            Dim ViewGroup As New Global.VelmeMex.WindowsForms.Toolsets.RibbonGroup("GroupView2D", "")
 
             Dim Full2D As New Button("ModelSettings", "", _Strings.LocalizedString("ModelSettings"), "Common\settings_16.png", "Common\settings_32.png", Tool.ToolSize.Small, "", True, True)
             With _ExtraTools.ToolProperties
@@ -302,7 +302,7 @@ Namespace UI
         ''' against command sets. Unlike ToolSet, this reads _ActiveTool.CommandSet with no Nothing
         ''' check, so an active tool is required.
         ''' </summary>
-        Public ReadOnly Property CommandSet As System.Collections.Generic.List(Of String) Implements IHasToolSet.CommandSet
+        Public ReadOnly Property CommandSet As System.Collections.Generic.List(Of String)
             Get
 
                 Dim Commands As New List(Of String) From

@@ -65,7 +65,7 @@ Partial Public NotInheritable Class Editor2D
                 {"windowtool", Function() New WindowTool(_vd, _Building, _StatusLabel, Units, Language, _ExtraTools.ToolProperties)},
                 {"roomtool", Function() New RoomTool(_vd.BaseControl, _Building, _StatusLabel, _ExtraTools.ApplicationCaresAboutFlats, _ExtraTools)},
                 {"dimensiontool", Function() New DimensionTool(_vd, _Building, _StatusLabel, Language, _ExtraTools)},
-                {"texttool", Function() New TextTool(_vd, _Building, _StatusLabel, Language)},
+                {"texttool", Function() New Tools.TextTool(_vd, _Building, _StatusLabel, Language)},
                 {"annotationtool", Function() New AnnotationTool(_vd, _Building, _StatusLabel)},
                 {"polylinetool", Function() New PolylineTool(_vd.BaseControl, _Building, _StatusLabel)},
                 {"rectangletool", Function() New RectangleTool(_vd, _Building, _StatusLabel)},
@@ -365,7 +365,7 @@ Partial Public NotInheritable Class Editor2D
 
   Private ReadOnly Property ViewAction As Boolean
     Get
-      Return Util.IsInViewAction(Document)
+      Return Tools.Util.IsInViewAction(Document)
     End Get
   End Property
 

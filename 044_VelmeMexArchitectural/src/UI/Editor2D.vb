@@ -110,7 +110,7 @@ Namespace UI
 
         Private _Building As Building
         Private _vd As vdFramedControl
-        Private _StatusLabel As Label
+        Private _StatusLabel As System.Windows.Forms.Label
         Private _FloorManager As FloorManager
 
         Private _FloorSketches As List(Of FloorSketch)
@@ -146,7 +146,7 @@ Namespace UI
         ''' <param name="statusLabel">The status label, where cursor coordinates are shown.</param>
         ''' <param name="floorsPanel">The panel where floors are shown.</param>
         ''' <remarks>Raises DataChanged message after modifications have been done.</remarks>
-        Public Sub New(building As Building, container As Control, statusLabel As Label, floorsPanel As Control,
+        Public Sub New(building As Building, container As Control, statusLabel As System.Windows.Forms.Label, floorsPanel As Control,
                       extraTools As IEditingTools, xpGrid As XPropertyGrid, language As String, units As Units)
 
             _Building = building

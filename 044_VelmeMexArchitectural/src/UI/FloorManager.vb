@@ -29,7 +29,7 @@ Public NotInheritable Class FloorManager
    Private ButtonWidth As Integer = 20
    Private ButtonHeight As Integer = 20
    Private _ChangeByCode As Boolean = false
-   Private _StatusLabel As Label
+   Private _StatusLabel As System.Windows.Forms.Label
    ''' <summary>
    ''' Shared across instances; each constructor replaces it with strings for the current
    ''' application language.
@@ -48,7 +48,7 @@ Public NotInheritable Class FloorManager
    Private _Units As Units
    Private extraTools As IEditingTools
 
-   Public Sub New(ByVal building As Building, ByVal FloorsPanel As Control, ByVal StatusLabel As Label, ByVal Units As Units, ByVal extraTools As IEditingTools)
+   Public Sub New(ByVal building As Building, ByVal FloorsPanel As Control, ByVal StatusLabel As System.Windows.Forms.Label, ByVal Units As Units, ByVal extraTools As IEditingTools)
       Me.building = building
       _StatusLabel = StatusLabel
       _FloorsPanel = FloorsPanel
@@ -65,13 +65,13 @@ Public NotInheritable Class FloorManager
       FloorNextButton.Name = "ButtonAddFloor"
       FloorNextButton.Text = ""
       FloorNextButton.ImageAlign = ContentAlignment.MiddleCenter
-      FloorNextButton.Image = Utils.GetImage("Overlays\plus_12.png")
+      FloorNextButton.Image = Global.VelmeMex.Imaging.Utils.GetImage("Overlays\plus_12.png")
       FloorNextButton.FlatStyle = FlatStyle.Flat
       FloorNextButton.FlatAppearance.BorderSize = 0
       FloorNextButton.Width = ButtonWidth
       FloorNextButton.Height = ButtonHeight
-      FloorNextButton.Margin = New Padding(0)
-      FloorNextButton.Padding = New Padding(0)
+      FloorNextButton.Margin = New System.Windows.Forms.Padding(0)
+      FloorNextButton.Padding = New System.Windows.Forms.Padding(0)
       VelmeMex.Applications.WindowsForms.Controls.AddToolTip(FloorNextButton, _Strings.LocalizedString("AddFloor"), 5000, 1000, 500, True, True)
       AddHandler FloorNextButton.Click, AddressOf ButtonAddFloor_Click
 
@@ -81,13 +81,13 @@ Public NotInheritable Class FloorManager
       FloorPreviousButton.Name = "ButtonDeleteFloor"
       FloorPreviousButton.Text = ""
       FloorPreviousButton.ImageAlign = ContentAlignment.MiddleCenter
-      FloorPreviousButton.Image = Utils.GetImage("Overlays\x_12.png")
+      FloorPreviousButton.Image = Global.VelmeMex.Imaging.Utils.GetImage("Overlays\x_12.png")
       FloorPreviousButton.FlatStyle = FlatStyle.Flat
       FloorPreviousButton.FlatAppearance.BorderSize = 0
       FloorPreviousButton.Width = ButtonWidth
       FloorPreviousButton.Height = ButtonHeight
-      FloorPreviousButton.Margin = New Padding(0)
-      FloorPreviousButton.Padding = New Padding(0)
+      FloorPreviousButton.Margin = New System.Windows.Forms.Padding(0)
+      FloorPreviousButton.Padding = New System.Windows.Forms.Padding(0)
       VelmeMex.Applications.WindowsForms.Controls.AddToolTip(FloorPreviousButton, _Strings.LocalizedString("DeleteFloor"), 5000, 1000, 500, True, True)
       AddHandler FloorPreviousButton.Click, AddressOf ButtonDeleteFloor_Click
 
@@ -128,9 +128,9 @@ Public NotInheritable Class FloorManager
          _tabStrip.ContextMenuStrip = New ContextMenuStrip
          AddHandler _tabStrip.ContextMenuStrip.Opening, AddressOf cmnuFloorTab_Opening
          With _tabStrip.ContextMenuStrip
-            .Items.Add(_Strings.LocalizedString("NewFloor"), Utils.GetImage("Common\Add.png"), AddressOf cmnuFloorTab_Click).Name = "AddFloor"
-            .Items.Add(_Strings.LocalizedString("Rename"), Utils.GetImage("Common\rename2.png"), AddressOf cmnuFloorTab_Click).Name = "RenameFloor"
-            .Items.Add(_Strings.LocalizedString("Delete"), Utils.GetImage("Common\Delete.png"), AddressOf cmnuFloorTab_Click).Name = "RemoveFloor"
+            .Items.Add(_Strings.LocalizedString("NewFloor"), Global.VelmeMex.Imaging.Utils.GetImage("Common\Add.png"), AddressOf cmnuFloorTab_Click).Name = "AddFloor"
+            .Items.Add(_Strings.LocalizedString("Rename"), Global.VelmeMex.Imaging.Utils.GetImage("Common\rename2.png"), AddressOf cmnuFloorTab_Click).Name = "RenameFloor"
+            .Items.Add(_Strings.LocalizedString("Delete"), Global.VelmeMex.Imaging.Utils.GetImage("Common\Delete.png"), AddressOf cmnuFloorTab_Click).Name = "RemoveFloor"
          End With
       End If
       ' Suppresses ActiveTabChanged while tabs are cleared and rebuilt; without it, each Tabs.Add
@@ -185,7 +185,7 @@ Public NotInheritable Class FloorManager
             Dim GroupFloors As New RibbonGroup("GroupFloors", _Strings.LocalizedString("Floor"))
             Dim CmbFloor As New VelmeMex.WindowsForms.Toolsets.Combobox("ComboFloors", VelmeMex.WindowsForms.Toolsets.Combobox.ComboboxStyle.DropDownList, 100)
             For Each floor As Floor In Building.Floors
-               CmbFloor.Items.Add(New ComboboxItem(floor, floor.Name, ""))
+               CmbFloor.Items.Add(New Global.VelmeMex.WindowsForms.Toolsets.ComboboxItem(floor, floor.Name, ""))
             Next
             CmbFloor.BindingObjectName = "Building"
             CmbFloor.BindingProperty = "ActiveFloor"
@@ -217,7 +217,7 @@ Public NotInheritable Class FloorManager
          Dim CmbFloors As VelmeMex.WindowsForms.Toolsets.Combobox = CType(Toolset.GetTool("ComboFloors"), VelmeMex.WindowsForms.Toolsets.Combobox)
          CmbFloors.Items.Clear()
          For Each floor As Floor In Building.Floors
-            CmbFloors.Items.Add(New ComboboxItem(floor, floor.Name, ""))
+            CmbFloors.Items.Add(New Global.VelmeMex.WindowsForms.Toolsets.ComboboxItem(floor, floor.Name, ""))
          Next
          Toolset.GetTool("RemoveFloor").Enabled = Building.Floors.Count > 1
          CmbFloors = Nothing

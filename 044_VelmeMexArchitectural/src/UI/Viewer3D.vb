@@ -1302,7 +1302,7 @@ Namespace UI
         End Property
 
 
-        Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+        Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
             Dim useCenter As Boolean = False
 
             ToolSet.UpdateToolState(ToolKey, e)
@@ -2023,7 +2023,7 @@ Namespace UI
             Dim t2 = New vdIFC.vdIFCProduct(_vd.ActiveDocument, "customObject", "test", vdIFC.vdIFCProduct.IfcElementTypeName.None, ent)
             t2.IFCType = "IfcWallStandardCase"
             Dim prop = New vdIFC.vdIFCProperties()
-            prop.Properties.Add(New VectorDraw.Professional.vdObjects.vdXProperty With {.Name = "test property name", .PropValue = "20 m ²"})
+            prop.Properties.Add(New VectorDraw.Professional.vdPrimaries.vdXProperty With {.Name = "test property name", .PropValue = "20 m ²"})
             site.Products.Add(t2)
 
             ifcComponent.Save(ifcDocument, "C:\Users\demo\Desktop\ifc files\viewer3d.ifc", Nothing)

@@ -183,7 +183,7 @@ Public Class frmPreviewFloorPlanImage
     ''' <summary>
     ''' This is computed from the model on each call, not from the values stored on the floor plan.
     ''' </summary>
-    Public ReadOnly Property BoundingBox() As Box
+    Public ReadOnly Property BoundingBox() As Global.VelmeMex.Geometry.Box
         Get
             Dim selection As vdSelection = New vdSelection
             For Each entity As vdFigure In Document.Model.Entities

@@ -70,12 +70,12 @@ Public Class pnlBuildingModel
     ''' </summary>
     Dim vdrawGarbageCollectionTimer As New Timer
 
-    Event FocusRibbonTab(ribbonTabKey As String) Implements IHasToolSet.FocusRibbonTab
-    Event GetTool(toolType As Type, ByRef tool As ToolStripItem) Implements IHasToolSet.GetTool
-    Event UpdateVisualisedToolset(toolElement As Object, DeleteExisting As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
+    Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
+    Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
+    Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Event DataChanged(c As Command, sender As Object) Implements IDataChanger.DataChanged
     Event GenericEvent(sender As Object, cmd As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
-    Event DeleteRibbonGroupTools(key As String) Implements IHasToolSet.DeleteRibbonGroupTools
+    Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
     ''' <summary>
     ''' extraTools must not be Nothing. The building is repaired with FixErrors and its geometry is
@@ -116,7 +116,7 @@ Public Class pnlBuildingModel
 
         SplitTree_BigVD.Panel1Collapsed = Not _Building.ViewSettings.ViewTree
         _ExtraTools.UpdateProjectTree()
-        Treeview.SetTreeViewTheme(ProjectTree)
+        Global.VelmeMex.WindowsForms.Treeview.SetTreeViewTheme(ProjectTree)
         ProjectTree.ShowLines = True
 
         checkSelectElementsInLayout.Text = _Strings.LocalizedString(checkSelectElementsInLayout.Name)
@@ -655,7 +655,7 @@ Public Class pnlBuildingModel
         If l3DVew Then DefaultFileName &= " 3D Model"
         Dim FullFileName As String = ""
 
-        Dim msg As DialogResult = vdUtil.Documents.SaveDocumentWithDialog(document, DefaultFileName, DefaultExportFolder, _DrawingFormStrings.LocalizedString("Export_as_DWG"), Constants.AutoCADVersions.vR2000, FullFileName)
+        Dim msg As DialogResult = vdUtil.Documents.SaveDocumentWithDialog(document, DefaultFileName, DefaultExportFolder, _DrawingFormStrings.LocalizedString("Export_as_DWG"), Global.VelmeMex.Drawings.Constants.AutoCADVersions.vR2000, FullFileName)
         If msg = DialogResult.OK Then
             MsgBox(StringFunctions.Merge(_Strings.LocalizedString("Msg_CreatedDWGSuccessfuly"), "", vbNewLine, DefaultFileName, vbNewLine), MsgBoxStyle.Information)
         ElseIf msg = DialogResult.Abort Then

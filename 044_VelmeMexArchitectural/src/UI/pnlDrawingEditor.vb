@@ -51,10 +51,10 @@ Public Class pnlDrawingEditor
 
 
 #Region "IHasToolSet"
-    Public Event DeleteRibbonGroupTools(ByVal sender As Object, ByVal ToolGroup As Toolsets.RibbonGroup, ByVal Options As Boolean) Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
-    Public Event FocusRibbonTab(ByVal sender As Object, ByVal tab As String) Implements Toolsets.IHasToolSet.FocusRibbonTab
-    Public Event GetTool(ByVal sender As Object, ByVal key As String, ByRef item As Object) Implements Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ByVal sender As Object, ByVal adjust As Boolean) Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Public Event DeleteRibbonGroupTools As Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements Toolsets.IHasToolSet.FocusRibbonTab
+    Public Event GetTool As Toolsets.IHasToolSet.GetToolEventHandler Implements Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
 
 #End Region
 
@@ -601,7 +601,7 @@ Public Class pnlDrawingEditor
     ''' The tool state is updated before Action reads its value, so Action receives the new state.
     ''' The osnap group's visibility then follows the master Osnap button.
     ''' </summary>
-    Public Sub UpdateMyToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ToolSet.UpdateToolState(ToolKey, e)
 
         Dim a = ToolSet.GetToolValue(ToolKey, e)
@@ -720,11 +720,11 @@ Public Class pnlDrawingEditor
                         InsertDWG()
 
                     Case "clipcopy"
-                        vdCommandAction.ClipCopyEx(Document)
+                        Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.ClipCopyEx(Document)
                     Case "clipcut"
-                        vdCommandAction.ClipCutEx(Document)
+                        Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.ClipCutEx(Document)
                     Case "clippaste"
-                        vdCommandAction.ClipPasteEx(Document)
+                        Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.ClipPasteEx(Document)
                 End Select
             End If
         End If

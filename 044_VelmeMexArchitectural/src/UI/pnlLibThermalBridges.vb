@@ -472,7 +472,7 @@ Public Class pnlLibThermalBridges : Inherits UserControl
     End Sub
 
     Private Function HaveDataForPaste() As Boolean
-        Return Util.ClipboardContainsData("LibThermalBridges")
+        Return Global.VelmeMex.WindowsForms.Util.ClipboardContainsData("LibThermalBridges")
     End Function
 
     Private Sub ClipboardCopy(lcut As Boolean)

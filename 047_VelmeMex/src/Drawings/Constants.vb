@@ -266,6 +266,8 @@ Public Class Constants
     R2000 = DWG2000
     vR2000 = DWG2000
     AutoCAD2018 = DWG2013
+    ''' <summary>The version new drawings are saved in.</summary>
+    CurrentDocumentVersion = DWG2013
 
   End Enum
 

@@ -213,6 +213,7 @@ Public Enum CursorType
     c2 = Pencil
     c14 = Check
     c17 = PolyFill
+    SizeAll = Move4Ways
 End Enum
 
 End Namespace

@@ -276,6 +276,11 @@ Namespace Drawings
                 AbsolutePath = 3
                 Embedded = 4
                 Undefined = 5
+                ' The names the print settings use: shipped with the setup, browsed to, embedded, other.
+                Standard = SetupDeployed
+                Browsed = AbsolutePath
+                EmbeddedFile = Embedded
+                Other = Undefined
             End Enum
             Protected _guid As Guid = Guid.NewGuid()
             Public Overloads Property guid() As Guid Implements ISerializable.guid

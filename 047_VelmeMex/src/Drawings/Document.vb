@@ -223,6 +223,27 @@ Public Class Document
   End Function
 
   ''' <summary>
+  ''' A polyline through the points as they are (open), filled solid with FillColor when it is not
+  ''' empty, else hatched with Hatch (Hatches.None for none) at HatchScale.
+  ''' </summary>
+  Public Function CreatePline(en As Boolean,
+                              vdColor As Object,
+                              PenWidth As Single,
+                              Layer As String,
+                              Points As IEnumerable(Of gPoint),
+                              FillColor As Color,
+                              Hatch As Constants.Hatches,
+                              HatchScale As Single,
+                              LineType As Constants.LineTypes,
+                              LineTypeScale As Double,
+                              Optional ToolTip As String = "") As vdPolyline
+    Dim pline As vdPolyline = CreatePline(en, vdColor, PenWidth, Layer, Points, VelmeMex.Geometry.Polyline.ClosedFlagArgument.LeaveAsIs,
+                                          Not FillColor.IsEmpty, FillColor, LineType, LineTypeScale, ToolTip)
+    If FillColor.IsEmpty Then vdUtil.Hatches.ApplyHatch(pline, Hatch, HatchScale)
+    Return pline
+  End Function
+
+  ''' <summary>
   ''' A circle; Filled fills it solid in its pen colour.
   ''' </summary>
   Public Function CreateCircle(en As Boolean,
@@ -268,6 +289,26 @@ Public Class Document
     rect.InsertionPoint = New gPoint(c.x + dx * cosR - dy * sinR, c.y + dx * sinR + dy * cosR, c.z)
     Prepare(rect, vdColor, 0, Layer, Constants.LineTypes.SOLID)
     vdUtil.Hatches.ApplyHatch(rect, Hatch, HatchScale)
+    Return Finish(en, rect)
+  End Function
+
+  ''' <summary>
+  ''' A Width x Height rectangle centred on Center with the hatch (Hatches.None for none) at
+  ''' HatchScale, drawn with the line type.
+  ''' </summary>
+  Public Function CreateRectangle(en As Boolean,
+                                  Layer As String,
+                                  vdColor As Object,
+                                  Center As gPoint,
+                                  Width As Double,
+                                  Height As Double,
+                                  Hatch As Constants.Hatches,
+                                  HatchScale As Single,
+                                  LineType As Constants.LineTypes,
+                                  LineTypeScale As Double) As vdRect
+    Dim rect As vdRect = CreateRectangle(False, Layer, vdColor, Width, Height, Center, 0, Hatch, HatchScale)
+    Prepare(rect, vdColor, 0, Layer, LineType)
+    rect.LineTypeScale = LineTypeScale
     Return Finish(en, rect)
   End Function
 

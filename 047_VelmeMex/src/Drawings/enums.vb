@@ -5,6 +5,8 @@ Namespace Drawings
 Public Enum ViewTypes
     TwoD = 2
     ThreeD = 3
+    View2D = TwoD
+    View3D = ThreeD
 End Enum
 Public Enum ViewTypes3D
     Wireframe = 1
@@ -13,5 +15,11 @@ Public Enum ViewTypes3D
     Boundaries = 4
     Surfaces = 5
     FlatArch = 6
+    ''' <summary>Seen straight from above or from below.</summary>
+    Top = 7
+    Bottom = 8
+    TopView = Top
+    SurfacesOnly = Surfaces
+    Opaque = Hide
 End Enum
 End Namespace

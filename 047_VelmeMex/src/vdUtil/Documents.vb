@@ -50,6 +50,19 @@ Public Class Documents
         Return txt
     End Function
 
+    ''' <summary>
+    ''' The text written large across the middle of the drawing, in the colour given, as the
+    ''' watermark of prints made without a licence. The caller removes it again.
+    ''' </summary>
+    Public Shared Function AddWatermark(Document As vdDocument, text As String, color As System.Drawing.Color) As vdText
+        Dim box = GetBoundingBox(Document, True)
+        Dim mid As gPoint = If(box Is Nothing OrElse box.IsEmpty, New gPoint(0, 0, 0), box.MidPoint)
+        Dim height As Double = If(box Is Nothing OrElse box.IsEmpty OrElse box.Height <= 0, 1.0, box.Height / 10)
+        Dim txt = AddTextToDocument(Document, text, mid, height, 0, PenColors.ByLayer, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerCen)
+        txt.PenColor.SystemColor = color
+        Return txt
+    End Function
+
     Public Shared Function AddLineToDocument(Document As vdDocument,
                                              PenColor As PenColors,
                                              PenWidth As Single,

@@ -8,5 +8,7 @@ Namespace Elements
         SingleLayerUnderCeiling = 2
         SingleLayerOnCableTray = 3
         SingleLayerOnLadder = 4
+        ''' <summary>Cables touching one another, bunched in air (the first arrangement of the grouping tables).</summary>
+        Cables_touching = BunchedInAir
     End Enum
 End Namespace

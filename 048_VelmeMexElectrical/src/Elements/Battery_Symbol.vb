@@ -238,7 +238,7 @@ Namespace Elements
             _LegendBoundingBox = GetLegendBoundingBox()
 
 
-            _BoundingBox = Box.FromBoxes(
+            _BoundingBox = VelmeMex.Geometry.Box.FromBoxes(
                    {_ElementBoundingBox}
                )
             If LegendVisible Then
@@ -247,11 +247,11 @@ Namespace Elements
 
         End Sub
 
-        Private Function GetElementBoundingBox() As Box
+        Private Function GetElementBoundingBox() As VelmeMex.Geometry.Box
             ' The footprint is length by depth, centred on Point and rotated by Angle; height does
             ' not affect the plan box.
             Dim p As New Rectangle(LengthU, DepthU, Point, Angle)
-            Return New Box({p.ToPolyline()})
+            Return New VelmeMex.Geometry.Box({p.ToPolyline()})
         End Function
 
 

@@ -571,7 +571,7 @@ Public Class BusBar
     Return bl
   End Function
 
-  Default Public Overrides ReadOnly Property GetEstimateOfQuantities(Optional IncludeSubPanelFeedingCable As Boolean = True) As EstimateOfQuantities
+  Public Overrides ReadOnly Property GetEstimateOfQuantities(Optional IncludeSubPanelFeedingCable As Boolean = True) As EstimateOfQuantities
     Get
       Dim eq = New EstimateOfQuantities
       ' Quantities list this bus bar's own materials before those of its children.

@@ -15,7 +15,8 @@ Namespace Elements
         LSZH_Rubber_Compound_FG21 = 6
 
         EPM_Rubber_Quality_FG16 = 7
-
+        ''' <summary>Thermoplastic elastomer; for the k factor it counts like PVC.</summary>
+        TPE = 8
     End Enum
 
     ''' <summary>

@@ -246,6 +246,8 @@ Public Class Circuit : Inherits BusbarElement : Implements IHasResources
         Feeder
         Incomer
         ExtraIncomer
+        ''' <summary>An extra incomer, the same as ExtraIncomer.</summary>
+        Extra = ExtraIncomer
     End Enum
     Public Enum ExtraIncomerPositions
         AtStart
@@ -1214,7 +1216,7 @@ Public Class Circuit : Inherits BusbarElement : Implements IHasResources
     ''' <summary>
     ''' Adds quantities for each material and, optionally, the feeding cable.
     ''' </summary>
-    Default Public Overrides ReadOnly Property GetEstimateOfQuantities(Optional includeSubPanelFeedingCable As Boolean = True) As EstimateOfQuantities
+    Public Overrides ReadOnly Property GetEstimateOfQuantities(Optional includeSubPanelFeedingCable As Boolean = True) As EstimateOfQuantities
         Get
             Dim estimate As New EstimateOfQuantities
             For Each mate As SwitchgearMaterial In Me.Materials

@@ -46,8 +46,8 @@ Namespace Elements
       Protected _tUser As New DataTypes.TDouble(1, "", "N3", 0.01, 5, 0.05, , , True)
 
       Protected _AirTemperatureSolarCable As New DataTypes.TInteger(1, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
-      Protected _AirTemperature As New DataTypes.TInteger(AmbientAirTemperatureIndex.Celcius30, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
-      Protected _SoilTemperature As New DataTypes.TInteger(AmbientGroundTemperatureIndex.Celcius20, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
+      Protected _AirTemperature As New DataTypes.TInteger(AmbientAirTemperatureIndex.Degrees30, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
+      Protected _SoilTemperature As New DataTypes.TInteger(AmbientGroundTemperatureIndex.Degrees20, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
       Protected _AirArrangement As New DataTypes.TInteger(1, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
       Protected _AirClearance As New DataTypes.TInteger(1, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
       Protected _AirPositioning As New DataTypes.TInteger(1, "", "", Decimal.MinValue, Decimal.MaxValue, 1, , , True)
@@ -66,7 +66,7 @@ Namespace Elements
       Public MustOverride ReadOnly Property ReferenceMethod As String
       Protected Overridable Sub InitializeProperties()
          ' Resets the air temperature to the 30 °C index.
-         _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius30
+         _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees30
       End Sub
       Protected Overridable Sub UpdateRestrictions(PropertyName As String)
          ' The flag doubles as a re-entry guard. It is set True while the restrictions are
@@ -533,17 +533,17 @@ Namespace Elements
             ' Values outside 10–60 in steps of 5 leave the stored index unchanged, but
             ' HandleChange is still raised.
             Select Case value
-               Case 10 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius10
-               Case 15 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius15
-               Case 20 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius20
-               Case 25 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius25
-               Case 30 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius30
-               Case 35 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius35
-               Case 40 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius40
-               Case 45 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius45
-               Case 50 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius50
-               Case 55 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius55
-               Case 60 : _AirTemperature.Value = AmbientAirTemperatureIndex.Celcius60
+               Case 10 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees10
+               Case 15 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees15
+               Case 20 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees20
+               Case 25 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees25
+               Case 30 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees30
+               Case 35 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees35
+               Case 40 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees40
+               Case 45 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees45
+               Case 50 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees50
+               Case 55 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees55
+               Case 60 : _AirTemperature.Value = AmbientAirTemperatureIndex.Degrees60
             End Select
             HandleChange("AirTemperatureInCelcius")
          End Set
@@ -582,14 +582,14 @@ Namespace Elements
             ' Values outside 5–40 in steps of 5 leave the stored index unchanged, but HandleChange
             ' is still raised.
             Select Case value
-               Case 5 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius5
-               Case 10 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius10
-               Case 15 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius15
-               Case 20 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius20
-               Case 25 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius25
-               Case 30 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius30
-               Case 35 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius35
-               Case 40 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Celcius40
+               Case 5 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees5
+               Case 10 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees10
+               Case 15 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees15
+               Case 20 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees20
+               Case 25 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees25
+               Case 30 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees30
+               Case 35 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees35
+               Case 40 : _SoilTemperature.Value = AmbientGroundTemperatureIndex.Degrees40
             End Select
             HandleChange("SoilTemperatureInCelcius")
          End Set

@@ -33,6 +33,9 @@ Namespace Elements
             OnCableTrays = 5
             InToGroundDirectly = 6
             InToGroundInDucts = 7
+            ''' <summary>Names of the ground methods used by the cable dialog: the same values as InToGroundDirectly and InToGroundInDucts.</summary>
+            BuriedDirectlyToEarth = InToGroundDirectly
+            BuriedInDuct = InToGroundInDucts
         End Enum
 
 #End Region

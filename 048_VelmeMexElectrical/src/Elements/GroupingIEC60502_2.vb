@@ -890,19 +890,19 @@ Namespace Elements
         Public ReadOnly Property SoilThermalResistivityValue As Double
             Get
                 Select Case _SoilThermalResistivity.Value
-                    Case IEC60502_2_SoilThermalResistivityIndex.Rho_700_K_m_W
+                    Case IEC60502_2_SoilThermalResistivityIndex.Value0_7
                         Return 0.7
-                    Case IEC60502_2_SoilThermalResistivityIndex.Rho_800_K_m_W
+                    Case IEC60502_2_SoilThermalResistivityIndex.Value0_8
                         Return 0.8
-                    Case IEC60502_2_SoilThermalResistivityIndex.Rho_900_K_m_W
+                    Case IEC60502_2_SoilThermalResistivityIndex.Value0_9
                         Return 0.9
-                    Case IEC60502_2_SoilThermalResistivityIndex.Rho_1000_K_m_W
+                    Case IEC60502_2_SoilThermalResistivityIndex.Value1_0
                         Return 1.0
-                    Case IEC60502_2_SoilThermalResistivityIndex.Rho_1500_K_m_W
+                    Case IEC60502_2_SoilThermalResistivityIndex.Value1_5
                         Return 1.5
-                    Case IEC60502_2_SoilThermalResistivityIndex.Rho_2000_K_m_W
+                    Case IEC60502_2_SoilThermalResistivityIndex.Value2_0
                         Return 2.0
-                    Case IEC60502_2_SoilThermalResistivityIndex.Rho_2500_K_m_W
+                    Case IEC60502_2_SoilThermalResistivityIndex.Value2_5
                         Return 2.5
                     Case Else
                         Return 3.0

@@ -875,11 +875,11 @@ Public Class Inverter
     Dim ps2 As gPoint = pM1.Polar(PI3div2, dx1 / 2 + 2 * dx4)
 
 
-    fg.AddFigure(New vdEllipse(Document.vdDoc, pM1, 5, 10, 2 * PI, 0, 2 * PI))
+    fg.AddFigure(New vdEllipse(Document.vdDoc, pM1, 5, 10, 2 * System.Math.PI, 0, 2 * System.Math.PI))
     fg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(ps1, ps2)))
 
-    Dim ps3 As gPoint = ps2.Polar(PI / 3, 4)
-    Dim ps4 As gPoint = ps2.Polar(2 * PI / 3, 4)
+    Dim ps3 As gPoint = ps2.Polar(System.Math.PI / 3, 4)
+    Dim ps4 As gPoint = ps2.Polar(2 * System.Math.PI / 3, 4)
     fg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(ps2, ps3, ps4)) With {.HatchProperties = New vdHatchProperties(VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid)})
 
 
@@ -888,13 +888,13 @@ Public Class Inverter
     fg.AddFigures(GetGridParalelRelayBoxPlusConnectionToSurgeBox(Document, p04A, p04B, IDS, p03AA, p03AB))
 
     ' Starts at the centre of the relay box; the arrowhead sits on that box's lower edge.
-    ps1 = p03AA.Polar(PI, dx1 / 2)
+    ps1 = p03AA.Polar(System.Math.PI, dx1 / 2)
     ps2 = ps1.Polar(PI3div2, dx1 / 2 + 2 * dx4)
     fg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(ps1, ps2)) With {.LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 10})
 
     Dim pM3a As gPoint = ps1.Polar(PI3div2, dx1 / 2)
-    Dim pM3b As gPoint = pM3a.Polar(-PI / 3, 4)
-    Dim pM3c As gPoint = pM3a.Polar(-2 * PI / 3, 4)
+    Dim pM3b As gPoint = pM3a.Polar(-System.Math.PI / 3, 4)
+    Dim pM3c As gPoint = pM3a.Polar(-2 * System.Math.PI / 3, 4)
     fg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(pM3a, pM3b, pM3c)) With {.HatchProperties = New vdHatchProperties(VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid)})
 
     '2b. Boxes - Surge Protection                                                                                                                           
@@ -916,7 +916,7 @@ Public Class Inverter
     Dim dy2 As Double = ibounds.Height + 3 * dx5
     ' Starts the outline left of the drawn boxes by the widths added above, and 2*dx5 below their
     ' lowest point.
-    Dim p07A As gPoint = ibounds.LowerRight.Polar(PI, ibounds.Width + dx2 + dx4 + dx1 + dx4 + dx5).Polar(PI3div2, dx5 * 2)
+    Dim p07A As gPoint = ibounds.LowerRight.Polar(System.Math.PI, ibounds.Width + dx2 + dx4 + dx1 + dx4 + dx5).Polar(PI3div2, dx5 * 2)
     Dim p07B As gPoint = p07A.Polar(PIdiv2, dy2)
 
     fg.AddFigure(New vdRect(Document.vdDoc, p07A, dx, dy2, 0) With {.LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 20})
@@ -980,7 +980,7 @@ Public Class Inverter
       ' The breaker block sits 15 right of the connection box outlet, with its label 26.25 left
       ' and 9 up.
       Dim CBPos As gPoint = p03AB.Polar(0, dxK1)
-      Dim p0 As gPoint = CBPos.Polar(PI, 26.25).Polar(PIdiv2, 9)
+      Dim p0 As gPoint = CBPos.Polar(System.Math.PI, 26.25).Polar(PIdiv2, 9)
       Dim SCBlock As vdBlock = Document.LoadBlock(BlockFullPath("_switchboard.DWG"), "")
       fg.AddFigure(Document.InsertBlock(SCBlock, CBPos, 0, 3, "0", "", Nothing, True))
       '*************************************************************************************                                                               
@@ -999,7 +999,7 @@ Public Class Inverter
       '-------------------------------------------------------------------------------------------------                                                     
       ' Line grid limit network / user                                                                                                                             
       Dim pm8 As gPoint = gPoint.MidPoint(p03BA, p03BB)
-      Dim p8D1 As gPoint = pm8.Polar(PI, 3 * dx1)
+      Dim p8D1 As gPoint = pm8.Polar(System.Math.PI, 3 * dx1)
       Dim p8D2 As gPoint = pm8.Polar(0, 2 * dx1)
       fg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p8D1, p8D2)) With {.LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 20, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Red), .PenWidth = 1})
       fg.AddFigure(New vdText(Document.vdDoc, "οριο δικτύου / χρήστη", p8D1.Polar(PIdiv2, 3), 1.5 * TextHeight1, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing) With {.PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Red)})  'κόκκινη γραμμή - όριο δικτύο χρήστη                                                                            
@@ -1034,7 +1034,7 @@ Public Class Inverter
     fg.Add(New vdRect(Document.vdDoc, p01A, dx1, dy, 0))
     fg.Add(New vdText(Document.vdDoc, "Capacitor", p01B.Polar(PIdiv2, 3), TextHeight1, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing))
     fg.Add(New vdPolyline(Document.vdDoc, New gPoints(p1C01, p1C02)))
-    Dim pBlockRef01 As gPoint = p1C01.Polar(PI, dx1 / 2)
+    Dim pBlockRef01 As gPoint = p1C01.Polar(System.Math.PI, dx1 / 2)
     fg.Add(Document.InsertBlock(CapacitorBlock, pBlockRef01, 0, 3, "0", "", Nothing, True))
 
     Return fg
@@ -1058,7 +1058,7 @@ Public Class Inverter
     fg.Add(New vdRect(Document.vdDoc, p01A, dx1, dy, 0))
     fg.Add(New vdText(Document.vdDoc, "DC/AC inverter", p01B.Polar(PIdiv2, 3), TextHeight1, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing))
     fg.Add(New vdPolyline(Document.vdDoc, New gPoints(p2C01, p2C02)))
-    Dim pBlockRef02 As gPoint = p2C01.Polar(PI, dx1 / 2)
+    Dim pBlockRef02 As gPoint = p2C01.Polar(System.Math.PI, dx1 / 2)
     fg.Add(Document.InsertBlock(TransistorBlock, pBlockRef02, 0, 3, "0", "", Nothing, True))
     Return fg
   End Function
@@ -1077,10 +1077,10 @@ Public Class Inverter
     fg.Add(New vdText(Document.vdDoc, "Line filter", p01B.Polar(PIdiv2, 3), TextHeight, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing))
     fg.Add(New vdPolyline(Document.vdDoc, New gPoints(pM1, pM2)))
 
-    Dim pBlockRef03 As gPoint = pM1.Polar(PI, 2 * IDS.BoxWidth / 3)
+    Dim pBlockRef03 As gPoint = pM1.Polar(System.Math.PI, 2 * IDS.BoxWidth / 3)
     fg.Add(Document.InsertBlock(chockBlock, pBlockRef03, 0, 2.0, "0", "", Nothing, True))
 
-    Dim pBlockRef04 As gPoint = pM1.Polar(PI, IDS.BoxWidth / 3)
+    Dim pBlockRef04 As gPoint = pM1.Polar(System.Math.PI, IDS.BoxWidth / 3)
     fg.Add(Document.InsertBlock(capacitorBlock, pBlockRef04, 0, 1.5, "0", "", Nothing, True))
 
     Return fg
@@ -1096,7 +1096,7 @@ Public Class Inverter
     fg.Add(New vdText(Document.vdDoc, "Grid parallel relay", p01B.Polar(PIdiv2, 3), IDS.ElementTextHeight, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing))
     fg.Add(New vdPolyline(Document.vdDoc, New gPoints(pM1, pM2)))
 
-    Dim pBlockRef05 As gPoint = pM1.Polar(PI, IDS.BoxWidth / 2)
+    Dim pBlockRef05 As gPoint = pM1.Polar(System.Math.PI, IDS.BoxWidth / 2)
     Dim RelayBlock As vdBlock = Document.LoadBlock(BlockFullPath("_relay_switch.DWG"), "")
     fg.Add(Document.InsertBlock(RelayBlock, pBlockRef05, 0, 1, "0", "", Nothing, True))
 
@@ -1113,7 +1113,7 @@ Public Class Inverter
     pM2 = pM1.Polar(0, 2 * IDS.DistanceDx4)
 
     ' The block sits at the box centre, raised by a quarter box plus 5.
-    Dim pBlockRef05 As gPoint = pM1.Polar(PI, IDS.BoxWidth / 2).Polar(PIdiv2, IDS.BoxWidth / 4 + 5)
+    Dim pBlockRef05 As gPoint = pM1.Polar(System.Math.PI, IDS.BoxWidth / 2).Polar(PIdiv2, IDS.BoxWidth / 4 + 5)
 
     fg.Add(New vdRect(Document.vdDoc, p01A, IDS.BoxWidth, IDS.BoxWidth, 0))
     fg.Add(New vdText(Document.vdDoc, "Surge protection", p01B.Polar(PIdiv2, 3), IDS.ElementTextHeight, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing))
@@ -1318,17 +1318,17 @@ Public Class Inverter
 
       '--------------------------------------------------------------                                                                                       
 
-      fsg.AddFigure(New vdText(Document.vdDoc, "BAT+", p2ca.Polar(PI, 3), TextHeight3, VdConstHorJust.VdTextHorRight, VdConstVerJust.VdTextVerCen, Nothing))
-      fsg.AddFigure(New vdText(Document.vdDoc, "BAT-", p2cb.Polar(PI, 3), TextHeight3, VdConstHorJust.VdTextHorRight, VdConstVerJust.VdTextVerCen, Nothing))
-      fsg.AddFigure(New vdText(Document.vdDoc, "COM", p2cb1.Polar(PI, 3), TextHeight3, VdConstHorJust.VdTextHorRight, VdConstVerJust.VdTextVerCen, Nothing))
+      fsg.AddFigure(New vdText(Document.vdDoc, "BAT+", p2ca.Polar(System.Math.PI, 3), TextHeight3, VdConstHorJust.VdTextHorRight, VdConstVerJust.VdTextVerCen, Nothing))
+      fsg.AddFigure(New vdText(Document.vdDoc, "BAT-", p2cb.Polar(System.Math.PI, 3), TextHeight3, VdConstHorJust.VdTextHorRight, VdConstVerJust.VdTextVerCen, Nothing))
+      fsg.AddFigure(New vdText(Document.vdDoc, "COM", p2cb1.Polar(System.Math.PI, 3), TextHeight3, VdConstHorJust.VdTextHorRight, VdConstVerJust.VdTextVerCen, Nothing))
 
       ' Only batteries after the first get labels on their left, where the line from the previous
       ' battery arrives.
       If i > 1 Then
         'Terminal labels on the left side of the following batteries
-        fsg.AddFigure(New vdText(Document.vdDoc, "BAT+", p2ca.Polar(PI, dx1 - 3), TextHeight3, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerCen, Nothing))
-        fsg.AddFigure(New vdText(Document.vdDoc, "BAT-", p2cb.Polar(PI, dx1 - 3), TextHeight3, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerCen, Nothing))
-        fsg.AddFigure(New vdText(Document.vdDoc, "COM", p2cb1.Polar(PI, dx1 - 3), TextHeight3, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerCen, Nothing))
+        fsg.AddFigure(New vdText(Document.vdDoc, "BAT+", p2ca.Polar(System.Math.PI, dx1 - 3), TextHeight3, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerCen, Nothing))
+        fsg.AddFigure(New vdText(Document.vdDoc, "BAT-", p2cb.Polar(System.Math.PI, dx1 - 3), TextHeight3, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerCen, Nothing))
+        fsg.AddFigure(New vdText(Document.vdDoc, "COM", p2cb1.Polar(System.Math.PI, dx1 - 3), TextHeight3, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerCen, Nothing))
       End If
 
 
@@ -1367,10 +1367,10 @@ Public Class Inverter
 
     Dim p4C1c As gPoint = p2cb1.Polar(0, 55)
     Dim p4C2c As gPoint = New gPoint(p4C1c.x, p01A_inverter.y)
-    Dim p4C0c As gPoint = gPoint.MidPoint(p4C1c, p4C2c).Polar(PI, 2)
+    Dim p4C0c As gPoint = gPoint.MidPoint(p4C1c, p4C2c).Polar(System.Math.PI, 2)
     fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2cb1, p4C1c, p4C2c)) With {.PenWidth = 1, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Blue), .LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 10})
     fsg.AddFigure(New vdText(Document.vdDoc, "COM", p4C2c.Polar(PIdiv2, 3), TextHeight3, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing))
-    fsg.AddFigure(New vdText(Document.vdDoc, "RS485 & Enable", p4C0c, TextHeight2, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing) With {.Rotation = PI / 2})
+    fsg.AddFigure(New vdText(Document.vdDoc, "RS485 & Enable", p4C0c, TextHeight2, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing) With {.Rotation = System.Math.PI / 2})
 
     Dim p5P1 As gPoint = p4C2c.Polar(0, 15)
     ' The communication line runs down to the level of pS1, then through pS1, pS2 and pS3 as given

@@ -378,7 +378,7 @@ Namespace Elements
 
             'Update Element bounding box
             '-----------------------
-            Me._BoundingBox = Box.FromBoxes({Me._ElementBoundingBox})
+            Me._BoundingBox = VelmeMex.Geometry.Box.FromBoxes({Me._ElementBoundingBox})
 
             'Expand Bounding Box to include Legend bounding Box
             '---------------------------------------------------
@@ -525,14 +525,14 @@ Namespace Elements
             Return s
 
         End Function
-        Private Function GetElementBoundingBox() As Box
+        Private Function GetElementBoundingBox() As VelmeMex.Geometry.Box
 
             'Get Figure at substitution point
             '----------------------------------
             Dim rec As Geometry.Rectangle = New Geometry.Rectangle(Me.LengthU, Me.DepthU, Me.Point, Me.Angle)
             ' This is the plan footprint only: LengthU by DepthU at Point, rotated by Angle.
             ' Height plays no part in it.
-            Return New Box({rec.ToPolyline})
+            Return New VelmeMex.Geometry.Box({rec.ToPolyline})
 
         End Function
 

@@ -44,6 +44,11 @@ Namespace Elements
             ZLINE = 32
             EARTH = 41
             Other = 99
+            ''' <summary>No type, as a filter every group: the same as UnDefined.</summary>
+            [None] = UnDefined
+            All = UnDefined
+            ''' <summary>General measurements, the same as Other.</summary>
+            General = Other
         End Enum
 
         ''' <summary>

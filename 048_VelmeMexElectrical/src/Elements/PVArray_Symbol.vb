@@ -546,7 +546,7 @@ Namespace Elements
             ' but it is added to the overall box only while the legend is visible.
             _ElementBoundingBox = GetElementBoundingBox()
             _LegendBoundingBox = GetLegendBoundingBox()
-            _BoundingBox = Box.FromBoxes(_ElementBoundingBox)
+            _BoundingBox = VelmeMex.Geometry.Box.FromBoxes(_ElementBoundingBox)
             If LegendVisible Then _BoundingBox.ExpandToInclude(_LegendBoundingBox)
         End Sub
         Public Overrides ReadOnly Property ResourceFile As String
@@ -643,7 +643,7 @@ Namespace Elements
             Next
             Return s
         End Function
-        Private Function GetElementBoundingBox() As Box
+        Private Function GetElementBoundingBox() As VelmeMex.Geometry.Box
             Dim rad_angle = Geometry.Angle.DToR(Angle)
             Dim x_rad_angle = Geometry.Angle.DToR(XAxisAngle)
             Dim r As Rectangle
@@ -660,7 +660,7 @@ Namespace Elements
                 r = New Rectangle(p, HeightU * NoOfModulesPerRow + (NoOfModulesPerRow - 1) * Clearance,
                                   LengthU * NoOfRows * System.Math.Cos(x_rad_angle), Angle)
             End If
-            Return New Box(r.ToPolyline)
+            Return New VelmeMex.Geometry.Box(r.ToPolyline)
         End Function
         Private ReadOnly Property ElementMatrix(Optional LimitOn2D As Boolean = False) As Matrix
             Get

@@ -341,7 +341,7 @@ Public Class PVStringFloorPlan
 
     Private _AnnualEnergyOutputSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "N0", Decimal.MinValue, Decimal.MaxValue, 1D, "", "",
                                                             False, "PVEnergyOutput", SchemaInfo.PropType.UnknownConstraints, False, "")
-    <PropertyCategory(PropertyCategory.Cat_PVEnergyOutput)>
+    <PropertyCategory(PropertyCategory.PVEnergyOutput)>
     <LocalizedNames("Annual energy output [kWh/year]", "Ετήσια παραγωγή ηλεκτρικής ενέργειας [kWh/year]")>
     Public ReadOnly Property AnnualEnergyOutput As Double
         Get
@@ -377,7 +377,7 @@ Public Class PVStringFloorPlan
         End Get
     End Property
 
-    <PropertyCategory(PropertyCategory.Cat_General)>
+    <PropertyCategory(PropertyCategory.General)>
     <LocalizedNames("Area [m²]", "Επιφάνεια [m²]")>
     Public ReadOnly Property Area As Double
         Get
@@ -386,7 +386,7 @@ Public Class PVStringFloorPlan
         End Get
     End Property
 
-    <PropertyCategory(PropertyCategory.Cat_General)>
+    <PropertyCategory(PropertyCategory.General)>
     Public ReadOnly Property NoOfPVModules As Integer
         Get
             ' Explicit panels take precedence. Once any exist, NoOfRows and NoOfModulesPerRow no
@@ -602,7 +602,7 @@ Public Class PVStringFloorPlan
         Else
             ' In grid mode, the bounding box is rebuilt from the tilted and rotated enclosing
             ' outline.
-            _BoundingBox = New Box(GetEnclosingPolyline)
+            _BoundingBox = New VelmeMex.Geometry.Box(GetEnclosingPolyline)
         End If
     End Sub
 
@@ -771,7 +771,7 @@ Public Class PVStringFloorPlan
     Public Function GetEnclosingPolyline() As Polyline
         ' The box is built at the origin in the grid's own plane, then tilted, rotated and moved
         ' by the same matrix as the generated panels.
-        Dim pl = New Box(VelmeMex.Geometry.Point.Zero, TotalWidth, TotalHeight).ToPolyline
+        Dim pl = New VelmeMex.Geometry.Box(VelmeMex.Geometry.Point.Zero, TotalWidth, TotalHeight).ToPolyline
         Dim mx = GetGridTransformationMatrix()
         pl.TransformBy(mx)
         Return pl
@@ -829,7 +829,7 @@ Public Class PVStringFloorPlan
         Return GetPanels().FirstOrDefault(Function(p) p.IsPointInside(point))
     End Function
 
-    <PropertyCategoryAttribute(PropertyCategory.Cat_PVEnergyOutput)>
+    <PropertyCategoryAttribute(PropertyCategory.PVEnergyOutput)>
     <LocalizedNamesAttribute("Location",
                              "Τοποθεσία")>
     Public ReadOnly Property Location As String

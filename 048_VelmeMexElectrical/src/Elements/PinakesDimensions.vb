@@ -5,6 +5,9 @@ Namespace Elements
     Public Enum PinakesDimensionsRowsDistance
         mm125 = 0
         mm150 = 1
+        ''' <summary>The normal distance between rows, 125 mm.</summary>
+        NormalDistance = mm125
+1
     End Enum
 
     Public Enum PinakesDimensionsConstructionIndex

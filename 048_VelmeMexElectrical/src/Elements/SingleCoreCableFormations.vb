@@ -16,5 +16,7 @@ Namespace Elements
     Public Enum SingleCoreFlatSpaced
         Vertical = 0
         Horizontal = 1
+        ''' <summary>Spaced vertically, the arrangement method G reads from the spaced column.</summary>
+        Spaced = Vertical
     End Enum
 End Namespace

@@ -752,7 +752,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
 
     Public Property LineColor As System.Drawing.Color = Nothing Implements IProtectiveDeviceCurves.LineColor
 
-    Public Property LineType As Drawings.Constants.LineTypes = Drawings.Constants.LineTypes.Continuous Implements IProtectiveDeviceCurves.LineType
+    Public Property LineType As Drawings.Constants.LineTypes = Drawings.Constants.LineTypes.SOLID Implements IProtectiveDeviceCurves.LineType
 
     Public Property LineWeight As Integer = 60 Implements IProtectiveDeviceCurves.LineWeight
 
@@ -762,22 +762,22 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
 
 #Region "ISerializable Implementation"
 
-    Public Sub Reset() Implements DataTypes.ISerializable.Reset
+    Public Sub Reset()
 
     End Sub
-    Public Function ToXml() As System.Xml.XmlElement Implements DataTypes.ISerializable.ToXml
+    Public Function ToXml() As System.Xml.XmlElement
 
     End Function
 
-    Public Sub ReadXmlNode(XMLNode As System.Xml.XmlElement) Implements DataTypes.ISerializable.ReadXmlNode
+    Public Sub ReadXmlNode(XMLNode As System.Xml.XmlElement)
 
     End Sub
 
-    Public Sub TFXRead(xmlDoc As System.Xml.XmlDocument, Optional root As System.Xml.XmlElement = Nothing) Implements DataTypes.ISerializable.TFXRead
+    Public Sub TFXRead(xmlDoc As System.Xml.XmlDocument, Optional root As System.Xml.XmlElement = Nothing)
 
     End Sub
 
-    Public Sub TFXWrite(ByVal xmlWriter As System.Xml.XmlTextWriter) Implements DataTypes.ISerializable.TFXWrite
+    Public Sub TFXWrite(ByVal xmlWriter As System.Xml.XmlTextWriter)
 
     End Sub
 

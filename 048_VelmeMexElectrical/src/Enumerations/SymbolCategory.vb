@@ -48,6 +48,7 @@ Namespace Enumerations
         FireExtinguishers = 401
         FireHoses = 402
         Other = 999
-
+        ''' <summary>No category (a symbol whose library entry is missing).</summary>
+        [None] = -1
     End Enum
 End Namespace

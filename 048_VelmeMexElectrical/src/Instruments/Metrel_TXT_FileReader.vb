@@ -45,7 +45,7 @@ Public Class Metrel_TXT_FileReader
             Dim mBundle As MeasurementGroup = GetMeasurementGroup(group)
             ' Nothing marks an unrecognised block, including the text before the first OBJECT
             ' line.
-            If mBundle IsNot Nothing Then mBook(Measurement.Types.all).Add(mBundle)
+            If mBundle IsNot Nothing Then mBook(Elements.Measurement.Types.all).Add(mBundle)
         Next
 
         Return mBook
@@ -95,20 +95,20 @@ Public Class Metrel_TXT_FileReader
         ' Branches are tried in order and the first match wins. Only the first two tests ignore
         ' case.
         If s.ToUpper.Contains("ΤΑΣΗ TRMS") Then
-            mb.GroupType = Measurement.Types.Voltage
+            mb.GroupType = Elements.Measurement.Types.Voltage
             mb.Measurements.Add(New Measurement("Ul-n", GetValue(s, "Uln:", "V"), "V"))
             mb.Measurements.Add(New Measurement("Ul-pe", GetValue(s, "Ulpe:", "V"), "V"))
             mb.Measurements.Add(New Measurement("Un-pe", GetValue(s, "Unpe:", "V"), "V"))
             mb.Measurements.Add(New Measurement("f", GetValue(s, "f:", "Hz"), "Hz"))
         ElseIf s.ToUpper.Contains("ΣΥΝΕΧΕΙΑ:") Then
-            mb.GroupType = Measurement.Types.Continuity
+            mb.GroupType = Elements.Measurement.Types.Continuity
             mb.Measurements.Add(New Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
             mb.Measurements.Add(New Measurement("Im", GetValue(s, "R", "mA"), "mA"))
             'ΜΟΝΩΣΗ
         ElseIf s.Contains("ΜΟΝΩΣΗ:") Or s.Contains("R ISO") Then
             x = GetValue(s, "R:", "MOhm")
             If x = 0 Then x = GetValue(s, "Rlpe:", "MOhm")
-            mb.GroupType = Measurement.Types.Riso
+            mb.GroupType = Elements.Measurement.Types.Riso
             mb.Measurements.Add(New Measurement("R", x, "MOhm"))
             ' The test time is fixed at 5 s and is not read from the block.
             mb.Measurements.Add(New Measurement("tt", 5, "s"))
@@ -123,7 +123,7 @@ Public Class Metrel_TXT_FileReader
                 x = GetValue(s, "Isc:", "kA")
                 x = x * 1000
             End If
-            mb.GroupType = Measurement.Types.ZLoop
+            mb.GroupType = Elements.Measurement.Types.ZLoop
             mb.Measurements.Add(New Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
             mb.Measurements.Add(New Measurement("Ik", x, "A"))
         ElseIf s.Contains("ΣΥΝΘΕΤΗ ΑΝΤΙΣΤΑΣΗ ΓΡΑΜΜΗΣ (Ζ-LINE)") Then
@@ -134,7 +134,7 @@ Public Class Metrel_TXT_FileReader
                 x = GetValue(s, "Isc:", "kA")
                 x = x * 1000
             End If
-            mb.GroupType = Measurement.Types.ZLINE
+            mb.GroupType = Elements.Measurement.Types.ZLINE
             mb.Measurements.Add(New Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
             mb.Measurements.Add(New Measurement("Ik", x, "A"))
         ElseIf s.Contains("ΔΔΡ: Ρεύμα διέγερσης") Or s.Contains("RCD I") Then
@@ -142,7 +142,7 @@ Public Class Metrel_TXT_FileReader
 
             'RCD-UC  Idn:200,0mA  Uc:  0,00V  OK   
 
-            mb.GroupType = Measurement.Types.RCD_trip_current
+            mb.GroupType = Elements.Measurement.Types.RCD_trip_current
             mb.Measurements.Add(New Measurement("I", GetValue(s, "I:", "mA"), "mA"))
             mb.Measurements.Add(New Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
             mb.Measurements.Add(New Measurement("tI", GetValue(s, "t:", "ms"), "ms"))
@@ -150,7 +150,7 @@ Public Class Metrel_TXT_FileReader
 
         ElseIf s.Contains("ΔΔΡ: Χρόνος διέγερσης") Then
 
-            mb.GroupType = Measurement.Types.RCD_trip_time
+            mb.GroupType = Elements.Measurement.Types.RCD_trip_time
             'Add Idn
             Dim Idn As Double = GetValue(s, "Idn:", "mA")
             mb.Measurements.Add(New Measurement("Idn", Idn, "mA"))
@@ -165,20 +165,20 @@ Public Class Metrel_TXT_FileReader
             mb.Measurements.Add(New Measurement("T", GetValue(s, "t:", "ms"), "ms"))
             mb.Measurements.Add(New Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
         ElseIf s.Contains("ΔΔΡ: Uc") Or s.Contains("RCD Uc") Then
-            mb.GroupType = Measurement.Types.RCD_Uc
+            mb.GroupType = Elements.Measurement.Types.RCD_Uc
             mb.Measurements.Add(New Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
             mb.Measurements.Add(New Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
         ElseIf s.Contains("ΔΔΡ: AUTO") Or s.Contains("RCD AUTO") Then
             x = GetValue(s, "t3:", "ms")
             ' Falls back to the 0° trip time when t3 is absent or 0.
             If x = 0 Then x = GetValue(s, "tA x 1 0°:", "ms")
-            mb.GroupType = Measurement.Types.RCD_AUTO
+            mb.GroupType = Elements.Measurement.Types.RCD_AUTO
             mb.Measurements.Add(New Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
             mb.Measurements.Add(New Measurement("Id", GetValue(s, "IStepA 0°:", "mA"), "mA"))
             mb.Measurements.Add(New Measurement("Ut", GetValue(s, "Uc:", "V"), "V"))
             mb.Measurements.Add(New Measurement("T", x, "ms"))
         ElseIf s.Contains("ΓΕΙΩΣΗ") Then
-            mb.GroupType = Measurement.Types.EARTH
+            mb.GroupType = Elements.Measurement.Types.EARTH
             mb.Measurements.Add(New Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
 
         Else
@@ -271,7 +271,7 @@ Public Class Metrel_TXT_FileReader
     ''' Both Uiso and Uc map to Ut, so the Uc values written by the RCD branches end up as Ut.
     ''' </summary>
     Private Sub SanitizeSymbols(mfile As MeasurementFile)
-        For Each mg As MeasurementGroup In mfile(Measurement.Types.all)
+        For Each mg As MeasurementGroup In mfile(Elements.Measurement.Types.all)
             For Each m As Measurement In mg.Measurements
                 Select Case m.Symbol
                     Case "Repe"

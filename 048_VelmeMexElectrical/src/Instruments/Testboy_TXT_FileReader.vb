@@ -62,7 +62,7 @@ Namespace Instruments
                 If result IsNot Nothing Then
                     ' Every group goes into the NothingB list whatever its GroupType, so consumers
                     ' must use GroupType to tell the tests apart.
-                    mfile.Measurements(Measurement.Types.NothingB).Add(result)
+                    mfile.Measurements(Elements.Measurement.Types.NothingB).Add(result)
                 End If
             Next
 
@@ -102,44 +102,44 @@ Namespace Instruments
             ' Keywords are matched on the upper-cased chunk, and the first matching branch wins,
             ' so keep the order if new keywords can overlap.
             If s.ToUpper.Contains("VOLTAGE") Then
-                mb.GroupType = Measurement.Types.Voltage
+                mb.GroupType = Elements.Measurement.Types.Voltage
 
                 mb.Measurements.Add(New Measurement("Ul-n", GetValue(s, "Uln:", "V"), "V"))
                 mb.Measurements.Add(New Measurement("Ul-pe", GetValue(s, "Ulpe:", "V"), "V"))
                 mb.Measurements.Add(New Measurement("Un-pe", GetValue(s, "Unpe:", "V"), "V"))
                 mb.Measurements.Add(New Measurement("f", GetValue(s, "f:", "Hz"), "Hz"))
             ElseIf s.ToUpper.Contains("R LOW") Then
-                mb.GroupType = Measurement.Types.Continuity
+                mb.GroupType = Elements.Measurement.Types.Continuity
 
                 mb.Measurements.Add(New Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
                 ' This value is not read from the file; it is always stored as 200 with no unit.
                 mb.Measurements.Add(New Measurement("Im", 200, ""))
             ElseIf s.ToUpper.Contains("R ISO") Then
-                mb.GroupType = Measurement.Types.Riso
+                mb.GroupType = Elements.Measurement.Types.Riso
 
                 mb.Measurements.Add(New Measurement("R", GetValue(s, "R:", "MOhm"), "MOhm"))
                 ' The test time is not read from the file; it is always 5 s.
                 mb.Measurements.Add(New Measurement("tt", 5, "s"))
                 mb.Measurements.Add(New Measurement("Ut", GetValue(s, "Um:", "V"), "V"))
             ElseIf s.ToUpper.Contains("ZS RCD") Then
-                mb.GroupType = Measurement.Types.ZLoop
+                mb.GroupType = Elements.Measurement.Types.ZLoop
 
                 mb.Measurements.Add(New Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
                 mb.Measurements.Add(New Measurement("Ik", GetValue(s, "Isc:", "A"), "A"))
             ElseIf s.ToUpper.Contains("Z-LINE") Then
-                mb.GroupType = Measurement.Types.ZLoop
+                mb.GroupType = Elements.Measurement.Types.ZLoop
 
                 mb.Measurements.Add(New Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
                 mb.Measurements.Add(New Measurement("Ik", GetValue(s, "Isc:", "A"), "A"))
             ElseIf s.ToUpper.Contains("RCD: TRIPOUT CURRENT") Then
-                mb.GroupType = Measurement.Types.RCD_trip_current
+                mb.GroupType = Elements.Measurement.Types.RCD_trip_current
 
                 mb.Measurements.Add(New Measurement("I", GetValue(s, "I:", "mA"), "mA"))
                 mb.Measurements.Add(New Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
                 mb.Measurements.Add(New Measurement("tI", GetValue(s, "tI:", "ms"), "ms"))
                 mb.Measurements.Add(New Measurement("Uci", GetValue(s, "Uci:", "V"), "V"))
             ElseIf s.ToUpper.Contains("RCD: TRIPOUT TIME") Then
-                mb.GroupType = Measurement.Types.RCD_trip_time
+                mb.GroupType = Elements.Measurement.Types.RCD_trip_time
 
                 Dim Idn = GetValue(s, "Idn:", "mA")
                 mb.Measurements.Add(New Measurement("Idn", Idn, "mA"))
@@ -151,19 +151,19 @@ Namespace Instruments
                 mb.Measurements.Add(New Measurement("T", GetValue(s, "t:", "ms"), "ms"))
                 mb.Measurements.Add(New Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
             ElseIf s.ToUpper.Contains("RCD: UC") Then
-                mb.GroupType = Measurement.Types.RCD_Uc
+                mb.GroupType = Elements.Measurement.Types.RCD_Uc
 
                 mb.Measurements.Add(New Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
                 mb.Measurements.Add(New Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
             ElseIf s.ToUpper.Contains("RCD: AUTO") Then
-                mb.GroupType = Measurement.Types.RCD_AUTO
+                mb.GroupType = Elements.Measurement.Types.RCD_AUTO
 
                 mb.Measurements.Add(New Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
                 mb.Measurements.Add(New Measurement("Id", GetValue(s, "IStepA 0°:", "mA"), "mA"))
                 mb.Measurements.Add(New Measurement("Ut", GetValue(s, "Uc:", "V"), "V"))
                 mb.Measurements.Add(New Measurement("T", GetValue(s, "tA x 1 0°:", "ms"), "ms"))
             ElseIf s.ToUpper.Contains("EARTH: RE") Then
-                mb.GroupType = Measurement.Types.EARTH
+                mb.GroupType = Elements.Measurement.Types.EARTH
 
                 mb.Measurements.Add(New Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
             Else
@@ -241,7 +241,7 @@ Namespace Instruments
         End Sub
 
         Private Sub SanitizeSymbols(mfile As MeasurementFile)
-            For Each m In mfile.Measurements(Measurement.Types.NothingB)
+            For Each m In mfile.Measurements(Elements.Measurement.Types.NothingB)
                 For Each m1 In m.Measurements
                     Select Case m1.Symbol
                         Case "Um"

@@ -310,7 +310,7 @@ Namespace Libraries
                 Me._GUID = Value
             End Set
         End Property
-        Public Property IsDummy As Boolean Implements ISerializable.IsDummy
+        Public Property IsDummy As Boolean
             Get
                 Return Me._IsDummy.Value
             End Get

@@ -14,6 +14,18 @@ Namespace Libraries
             [Tripping]
             [LetThroughCurrent]
             [letThroughEnergy]
+            ''' <summary>Short-time delay band of a circuit breaker.</summary>
+            [Delay]
+            ''' <summary>Service breaking capacity (Ics) limit.</summary>
+            [Ics]
+            ''' <summary>Cable or device damage curve.</summary>
+            [Damage]
+            ''' <summary>Total clearing curve of a fuse.</summary>
+            [Clearing]
+            ''' <summary>Production (generator) decrement curve.</summary>
+            [Production]
+            ''' <summary>Current-limiting curve.</summary>
+            [Limited]
         End Enum
 #End Region
 

@@ -109,7 +109,7 @@ Public Class CharacteristicsGroup
 	''' <value>
 	''' A System.Guid value indicating the object's unique identifier.
 	''' </value>
-	Public Property guid As Guid Implements IHasResources.guid, ISerializable.guid
+	Public Property guid As Guid Implements ISerializable.guid
 		Get
 			Return _GUID
 		End Get

@@ -112,7 +112,7 @@ Namespace Libraries
         ''' select NameGerman. Adding a language means adding a field, a property and a case in both
         ''' the getter and the setter.
         ''' </summary>
-        Public Property Name() As String Implements ISerializable.Name
+        Public Property Name() As String
             Get
                 Select Case Application.Current.Language.ToLowerInvariant()
                     Case "greek" : Return Me.NameGreek

@@ -173,6 +173,10 @@ Namespace Libraries
             BusbarSide = 0
             LoadSideBottom = 1
             LoadSideFree = 2
+            ''' <summary>A meter that is not drawn (its material is invisible on the diagrams).</summary>
+            InvisibleMaterial = 3
+            ''' <summary>No voltmeter connection.</summary>
+            [None] = 4
         End Enum
 
         Enum AmmeterConnections
@@ -390,6 +394,22 @@ Namespace Libraries
             Reactors = 532
 
             Undefined = 1002
+            ''' <summary>Low-voltage ammeters, the same application as MeasuringCurrent.</summary>
+            LowVoltageMeasuringCurrent = MeasuringCurrent
+            ''' <summary>Low-voltage cosφ meters and multimeters, the same application as MeasuringGeneral.</summary>
+            LowVoltageMeasuringCosfCurrent = MeasuringGeneral
+            ''' <summary>Monitoring modules of surge protection devices.</summary>
+            SPDMonitoring = 33
+            ''' <summary>Overcurrent protection with built-in metering.</summary>
+            OvercurrentProtectionWithMetering = 17
+            ''' <summary>Main disconnect switches of a board.</summary>
+            MainDisconnectSwDuoraciti = 1003
+            ''' <summary>The main supply device of a board.</summary>
+            MainSupply = 1004
+            ''' <summary>Energy metering units.</summary>
+            Metering = 1007
+            ''' <summary>Not defined yet, the same as Undefined.</summary>
+            NotDefined = Undefined
         End Enum
 
 
@@ -419,6 +439,12 @@ Namespace Libraries
             Multimeter_Digital = &HB4  '180
 
             Automatic_Transfer_Switching = &HBE  '190
+            ''' <summary>No secondary application, the same as None.</summary>
+            NotDefined = [None]
+            ''' <summary>Differential relay combined with a circuit breaker, field (pediki) mounting.</summary>
+            DiffernatialRelayPlusCircuitBrPediki = &H43
+            ''' <summary>Differential relay combined with a circuit breaker, high (ypsilo) mounting.</summary>
+            DiffernatialRelayPlusCircuitBrYpsilo = &H44
         End Enum
 
 
@@ -441,6 +467,15 @@ Namespace Libraries
             ACB = 4
 
             MotorProtection = 5
+            ''' <summary>Moulded-case circuit breaker, the same as MCCB.</summary>
+            MoldedCircuitBreaker = MCCB
+            Moulded_case_circuit_breaker = MCCB
+            ''' <summary>Air circuit breaker, the same as ACB.</summary>
+            Air_circuit_breaker = ACB
+            ''' <summary>Overcurrent protection relay.</summary>
+            OverCurrentProtectionRelay = 6
+            ''' <summary>Residual current circuit breaker.</summary>
+            ResidualCurrentCircuitBreaker = 7
         End Enum
 
         Public Property CircuitPhases As Integer

@@ -8,7 +8,7 @@ Namespace Libraries
 	''' <remarks>Note that this is what VelmeMex electrical CAD program calls a "Material <i>category</i>", whereas this word usually refers to set of materials class in VelmeMex applications.</remarks>
 	Public Class MaterialCategory : Implements VelmeMex.DataTypes.ISerializable
 
-		Public Property guid As Guid = Guid.NewGuid
+		Public Property guid As Guid = Guid.NewGuid Implements VelmeMex.DataTypes.ISerializable.guid
 
 		Public Sub New()
 			' Field initializers run before the constructor body, so _SubCategories already exists

@@ -97,7 +97,7 @@ Public Class MaterialDetails
     ''' <summary>
     ''' Identity of this size entry, separate from the dimension symbol's GUID.
     ''' </summary>
-    Public Property guid As Guid
+    Public Property guid As Guid Implements VelmeMex.DataTypes.ISerializable.guid
         Get
             Return _GUID
         End Get

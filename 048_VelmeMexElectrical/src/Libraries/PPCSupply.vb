@@ -16,7 +16,7 @@ Namespace Libraries
     ''' unless guid is also copied.
     ''' </summary>
     Private _GUID As Guid = System.Guid.NewGuid
-    Property guid As Guid
+    Property guid As Guid Implements ISerializable.guid
       Get
         Return _GUID
       End Get

@@ -284,7 +284,7 @@ End Property
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property guid As Guid
+    Public Property guid As Guid Implements ISerializable.guid
         Get
             Return _GUID
         End Get

@@ -252,7 +252,7 @@ Namespace Products
             ' left of the origin centres the row.
             Dim L1 = CH * cols + (cols - 1) * clearance
             Dim p0 = Geometry.Point.Zero
-            Dim p1 = p0.Polar(pi, L1 / 2)
+            Dim p1 = p0.Polar(System.Math.PI, L1 / 2)
             Dim p11 = p1
             Dim radInfo As Double = 0.0175
             For j = 1 To rows
@@ -270,7 +270,7 @@ Namespace Products
                     ' Picks a point half a module to the left of vertex 2 and a quarter of the
                     ' plan height below it. The V from vertex 1 through this point to vertex 2
                     ' therefore depends on the vertex order returned by ToVdPolyline.
-                    Dim pjunct = pto.Point2d.Polar(pi, CH / 2).Polar(-pi / 2, CV / 4)
+                    Dim pjunct = pto.Point2d.Polar(System.Math.PI, CH / 2).Polar(-System.Math.PI / 2, CV / 4)
                     Dim pl1 = New vdPolyline(document, New gPoints(p1o, pjunct, pto))
                     list.Add(pl1)
 
@@ -280,7 +280,7 @@ Namespace Products
                     ' handle radiation info
                     If moduleColors(i - 1, j - 1).C Then
                         ' The radiation marker sits CV/8 above the junction point.
-                        Dim pcenter = pjunct.Polar(pi / 2, CV / 8)
+                        Dim pcenter = pjunct.Polar(System.Math.PI / 2, CV / 8)
                         Dim cr = New vdCircle(document, pcenter, radInfo)
                         cr.PenColor = New vdColor(Color.Red)
                         cr.Label = "013"
@@ -291,7 +291,7 @@ Namespace Products
                 Next
 
                 ' move to next row
-                p11 = p1.Polar(pi / 2, (CV + clearance) * j)
+                p11 = p1.Polar(System.Math.PI / 2, (CV + clearance) * j)
 
             Next
 
@@ -324,7 +324,7 @@ Namespace Products
             Dim LRow = Rows * h + (Rows - 1) * Clearance
 
             Dim p0 = Point.Zero
-            Dim p1 = p0.Polar(pi, LCol / 2)
+            Dim p1 = p0.Polar(System.Math.PI, LCol / 2)
             Dim p11 = p1
 
             ' The glass inset is stepped along the 45° diagonals. 0.04 gives about 0.028 in both x
@@ -336,9 +336,9 @@ Namespace Products
                 For i = 1 To Cols
 
                     ' corners of a module
-                    Dim p2 = p11.Polar(pi / 2, h)
+                    Dim p2 = p11.Polar(System.Math.PI / 2, h)
                     Dim p3 = p2.Polar(0, w)
-                    Dim p4 = p3.Polar(-pi / 2, h)
+                    Dim p4 = p3.Polar(-System.Math.PI / 2, h)
 
                     ' frame polylines
                     Dim plFrameOuter = New Polyline(True, p11, p4, p3, p2)
@@ -347,10 +347,10 @@ Namespace Products
                     Dim plFrame = New Polyline(True, p11, p4, p3, p2) With {.Z = th}
 
                     ' surface polyline
-                    Dim p21 = p11.Polar(pi / 4, dC)
-                    Dim p22 = p2.Polar(-pi / 4, dC)
-                    Dim p23 = p3.Polar(5 * pi / 4, dC)
-                    Dim p24 = p4.Polar(3 * pi / 4, dC)
+                    Dim p21 = p11.Polar(System.Math.PI / 4, dC)
+                    Dim p22 = p2.Polar(-System.Math.PI / 4, dC)
+                    Dim p23 = p3.Polar(5 * System.Math.PI / 4, dC)
+                    Dim p24 = p4.Polar(3 * System.Math.PI / 4, dC)
                     Dim plSurface = New Polyline(True, p21, p24, p23, p22) With {.Z = th}
 
                     ' inserting faces
@@ -386,7 +386,7 @@ Namespace Products
                 Next
 
                 ' moving to next row !
-                p11 = p1.Polar(pi / 2, (h + Clearance) * j)
+                p11 = p1.Polar(System.Math.PI / 2, (h + Clearance) * j)
 
             Next
 
@@ -445,12 +445,12 @@ Namespace Products
             ' shading polyline calculation
             Dim Lhy = Harray * Math.Cos(ti)
             Dim Lvt = Harray * Math.Sin(ti)
-            Dim p11 = pArr.Polar(pi / 2 + rot, Lhy)
+            Dim p11 = pArr.Polar(System.Math.PI / 2 + rot, Lhy)
             ' The shadow is cast along the plan angle north minus azimuth.
             Dim dlt = north - azim
             p11 = p11.Polar(dlt, Lvt / Math.Abs(Math.Tan(alti)))
-            Dim p21 = pArr.Polar(pi + rot, Warray)
-            Dim p22 = p11.Polar(pi + rot, Warray)
+            Dim p21 = pArr.Polar(System.Math.PI + rot, Warray)
+            Dim p22 = p11.Polar(System.Math.PI + rot, Warray)
 
             ' The corners run base left, base right, shadow right and shadow left.
             Dim pl = New Polyline(True, p21, pArr, p11, p22)

@@ -19,7 +19,7 @@ Public Class DieselGeneratorsList : Inherits Section
    Implements IDeferredProduction
 #Region " Members "
    Private _Strings As LocalizedStrings
-   Private _Doc As Document
+   Private _Doc As VelmeMex.Documents.Document
    Private _ProjectName As String = ""
    Private _OfficeName As String = ""
    Private _Logo As Image = Nothing
@@ -32,7 +32,7 @@ Public Class DieselGeneratorsList : Inherits Section
 #End Region ' IDeferredProduction Implementation
 
 #Region " Construction and Destruction "
-   Public Sub New(Document As Document, Families As IList(Of ModelTable), Optional OfficeName As String = "", Optional ProjectName As String = "", Optional Logo As Image = Nothing, Optional FooterDate As String = "")
+   Public Sub New(Document As VelmeMex.Documents.Document, Families As IList(Of ModelTable), Optional OfficeName As String = "", Optional ProjectName As String = "", Optional Logo As Image = Nothing, Optional FooterDate As String = "")
       MyBase.New("")
       ' The string resource name is built from the type name and the current language, e.g.
       ' "rptDieselGeneratorsList_" followed by the language.
@@ -56,7 +56,7 @@ Public Class DieselGeneratorsList : Inherits Section
    ''' Initializes the header and footer of the Section.
    ''' </summary>
    ''' -------------------------------------------------------------------------
-   Public Sub InitializeHeaderFooter() Implements Documents.IDeferredProduction.InitializeHeaderFooter
+   Public Sub InitializeHeaderFooter()
       Dim Page As String = SimpleLocalization.L("Page", "Σελίδα")
       Dim From As String = SimpleLocalization.L("from", "από")
       MyBase.InitializeHeaderFooterForProjectReport(_Doc, _Logo, _OfficeName, _FooterDate, _ProjectName, Page, From)
@@ -108,31 +108,31 @@ Public Class DieselGeneratorsList : Inherits Section
    ''' Header table.
    ''' </summary>
    ''' --------------------------------------------------------------------------
-   Private Function GetHeaderTable(Family As DieselGeneratorTable) As Table
-      Dim Table As New Table(PageNetWidth, {25, 75})
+   Private Function GetHeaderTable(Family As DieselGeneratorTable) As VelmeMex.Documents.Table
+      Dim Table As New VelmeMex.Documents.Table(PageNetWidth, {25, 75})
       With Table
          .Cell_ActiveStyle = _Doc.GetStyle("SmallLabel")
          .Cell_ActiveHorizontalAlignment = [Style].HorizontalAlignments.Left
          .Cell_ActiveBackColor = Nothing
 
-         .AddCell(_Strings.LocalizedString("Manufacturer"), Nothing, Document.ReportTableHeaderColor)
+         .AddCell(_Strings.LocalizedString("Manufacturer"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
          .AddCell(Family.ManufacturerName)
-         .AddCell(_Strings.LocalizedString("Series"), Nothing, Document.ReportTableHeaderColor)
+         .AddCell(_Strings.LocalizedString("Series"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
          .AddCell(Family.CategoryName)
-         .AddCell(_Strings.LocalizedString("Family"), Nothing, Document.ReportTableHeaderColor)
+         .AddCell(_Strings.LocalizedString("Family"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
          .AddCell(Family.Name)
-         .AddCell(_Strings.LocalizedString("Phases"), Nothing, Document.ReportTableHeaderColor)
+         .AddCell(_Strings.LocalizedString("Phases"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
          .AddCell(Family.Phases.ToString("N0"))
-         .AddCell(_Strings.LocalizedString("RatedVoltage"), Nothing, Document.ReportTableHeaderColor)
+         .AddCell(_Strings.LocalizedString("RatedVoltage"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
          ' Rated voltage is shown with no decimals and a unit, e.g. 400 gives "400 V".
          .AddCell($"{Family.RatedVoltage.ToString("N0")} V")
-         .AddCell(_Strings.LocalizedString("Notes"), Nothing, Document.ReportTableHeaderColor)
+         .AddCell(_Strings.LocalizedString("Notes"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
          .AddCell(Family.Notes)
 
          ' The data sheet link is taken from the first model only. A family without models gets no
          ' Link row.
          If Family.Models.Count > 0 Then
-            .AddCell("Link", Nothing, Document.ReportTableHeaderColor)
+            .AddCell("Link", Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
             .AddCell(Family.Models(0).ProductDataSheet)
          End If
 
@@ -145,18 +145,18 @@ Public Class DieselGeneratorsList : Inherits Section
    ''' Generates image table.
    ''' </summary>
    ''' --------------------------------------------------------------------------
-   Private Function GetIndicativePhotoTable(Family As DieselGeneratorTable) As Table
-      Dim Table As New Table(PageNetWidth, {100})
+   Private Function GetIndicativePhotoTable(Family As DieselGeneratorTable) As VelmeMex.Documents.Table
+      Dim Table As New VelmeMex.Documents.Table(PageNetWidth, {100})
       With Table
          ' Keeps the caption row and the photo on the same page.
          .KeepTogether = True
          .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
          .Cell_ActiveHorizontalAlignment = [Style].HorizontalAlignments.Center
-         .Cell_ActiveBackColor = Document.ReportTableHeaderColor
-         .AddCell(_Strings.LocalizedString("IndicativePhoto"), Nothing, Document.ReportTableHeaderColor)
+         .Cell_ActiveBackColor = VelmeMex.Documents.Document.ReportTableHeaderColor
+         .AddCell(_Strings.LocalizedString("IndicativePhoto"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
 
          ' The photo is scaled to half the net page width and centred in its cell.
-         .AddCell(New Table.Cell(
+         .AddCell(New VelmeMex.Documents.Table.Cell(
                   New Image(Family.ImageBitmap, PageNetWidth * 0.5F, True, [Style].HorizontalAlignments.Left), Nothing,
                   [Style].HorizontalAlignments.Center, [Style].VerticalAlignments.Center))
       End With
@@ -168,15 +168,15 @@ Public Class DieselGeneratorsList : Inherits Section
    ''' Generates dimension drawing table.
    ''' </summary>
    ''' --------------------------------------------------------------------------
-   Private Function GetDimensionDrawingTable(Family As DieselGeneratorTable) As Table
-      Dim Table As New Table(PageNetWidth, {100})
+   Private Function GetDimensionDrawingTable(Family As DieselGeneratorTable) As VelmeMex.Documents.Table
+      Dim Table As New VelmeMex.Documents.Table(PageNetWidth, {100})
       With Table
          .KeepTogether = True
          .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
          .Cell_ActiveHorizontalAlignment = [Style].HorizontalAlignments.Center
-         .Cell_ActiveBackColor = Document.ReportTableHeaderColor
-         .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Document.ReportTableHeaderColor)
-         .AddCell(New Table.Cell(
+         .Cell_ActiveBackColor = VelmeMex.Documents.Document.ReportTableHeaderColor
+         .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, VelmeMex.Documents.Document.ReportTableHeaderColor)
+         .AddCell(New VelmeMex.Documents.Table.Cell(
                   New Image(Family.DimensionDrawingBitmap, PageNetWidth * 0.5F, True, [Style].HorizontalAlignments.Left), Nothing,
                   [Style].HorizontalAlignments.Center, [Style].VerticalAlignments.Center))
       End With
@@ -188,16 +188,16 @@ Public Class DieselGeneratorsList : Inherits Section
    ''' Generates model list table.
    ''' </summary>
    ''' --------------------------------------------------------------------------
-   Private Function GetModelsTable(Family As DieselGeneratorTable) As Table
+   Private Function GetModelsTable(Family As DieselGeneratorTable) As VelmeMex.Documents.Table
       ' Twelve column widths that sum to 100: No, Model and CatalogueNo (4+20+13), five Properties
       ' columns (7+8+8+8+8), then three dimensions and weight (6 each).
-      Dim Table As New Table(PageNetWidth, {4, 20, 13,
+      Dim Table As New VelmeMex.Documents.Table(PageNetWidth, {4, 20, 13,
                                             7, 8, 8, 8, 8, 6, 6, 6, 6})
       With Table
          .KeepTogether = True
          .Cell_ActiveStyle = _Doc.GetStyle("Small")
          .Cell_ActiveHorizontalAlignment = [Style].HorizontalAlignments.Center
-         .Cell_ActiveBackColor = Document.ReportTableHeaderColor
+         .Cell_ActiveBackColor = VelmeMex.Documents.Document.ReportTableHeaderColor
 
          ' Once spans are counted, every header row must fill exactly 12 columns. The title spans
          ' all 12. No, Model and CatalogueNo span the next four rows. Properties spans 5 columns,

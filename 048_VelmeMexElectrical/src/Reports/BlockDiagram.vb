@@ -76,7 +76,7 @@ Namespace Reports
             Content.Add(page)
         End Sub
 
-        Public Event FillStatusChanged(obj As Object) Implements Documents.IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As Documents.IDeferredProduction.FillStatusChangedEventHandler Implements Documents.IDeferredProduction.FillStatusChanged
 
     End Class
 End Namespace

@@ -28,7 +28,7 @@ Namespace Reports
 		Private _cableType As CableType
 		Private _aPoles As List(Of Int32)
 
-		Public Event FillStatusChanged(ByVal obj As IDeferredProduction) Implements IDeferredProduction.FillStatusChanged
+		Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
 		''' <summary>
 		''' aPoles is stored as the same list object, so changes the caller makes before FillContent
@@ -56,7 +56,7 @@ Namespace Reports
 
 		End Sub
 
-		Public Sub FillContent()
+		Public Sub FillContent() Implements IDeferredProduction.FillContent
 
 			' Clearing first lets FillContent run again without duplicating the content. Header
 			' and footer are rebuilt on each run.

@@ -21,7 +21,7 @@ Namespace Reports
         Private _FooterDate As String = ""
         Private _Manufacturer As Electrical.Libraries.Material.Manufacturers
 
-        Public Event FillStatusChanged(ByVal Section As Section, ByVal Started As Boolean) Implements Documents.IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As Documents.IDeferredProduction.FillStatusChangedEventHandler Implements Documents.IDeferredProduction.FillStatusChanged
         Private _lstCircuits As List(Of Libraries.Feeder)
         Private _Sketcher As Sketches.Singleline
 
@@ -57,7 +57,7 @@ Namespace Reports
         ''' Content is cleared first, so calling this again rebuilds the section instead of
         ''' appending to it.
         ''' </summary>
-        Public Sub FillContent()
+        Public Sub FillContent() Implements Documents.IDeferredProduction.FillContent
             Content.Clear()
             InitializeHeaderFooter()
 

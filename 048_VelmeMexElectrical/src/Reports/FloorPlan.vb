@@ -30,7 +30,7 @@ Public Class FloorPlan
 #End Region
 #Region "Private Member Variables"
 
-    Private _Doc As Document
+    Private _Doc As VelmeMex.Documents.Document
     Private _Project As ElectricalProject
     Private _dc As vdDocumentComponent
     Private Shared _Strings As LocalizedStrings
@@ -43,7 +43,7 @@ Public Class FloorPlan
 #End Region
 #Region "Constructors"
 
-    Public Sub New(Document As Document, Project As ElectricalProject, floor As Architectural.Elements.Floor)
+    Public Sub New(Document As VelmeMex.Documents.Document, Project As ElectricalProject, floor As Architectural.Elements.Floor)
         MyBase.New(floor.Name, Section.PageOrientations.Portrait, Section.PaperSizes.A4)
         ' The strings are Shared and loaded by the first instance, in the language active at that
         ' moment.

@@ -69,7 +69,7 @@ Namespace Reports
 
         End Sub
 
-        Public Sub InitializeHeaderFooter() Implements IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             Dim p As String = SimpleLocalization.L("Page", "Σελίδα")
             Dim ofp As String = SimpleLocalization.L("of", "από")
             MyBase.InitializeHeaderFooterForProjectReport(_doc, New Documents.Image(Me._RS.LogoForHeader), Me._RS.Footer, Me._RS.DateToString, Me._project.FullName, p, ofp)

@@ -62,7 +62,7 @@ Namespace Reports
 
 
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             'Clear content
             Content.Clear()
 

@@ -19,7 +19,7 @@ Namespace Reports
 		Inherits Section
 		Implements IDeferredProduction, IReportWithPinakesSelection
 
-		Private _doc As Document
+		Private _doc As VelmeMex.Documents.Document
 		Private ReadOnly _strings As New LocalizedStrings($"ElectricalDesign\rpt{TypeName(Me)}_{Application.Current.Language}")
 		Private _RS As VelmeMex.Reports.Settings
 		Private _project As ElectricalProject
@@ -27,7 +27,7 @@ Namespace Reports
 
 		Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
-		Public Sub New(Document As Document, project As ElectricalProject, listPinakes As VelmeMex.TSystem.ComponentModel.ExtendedList(Of Elements.Pinakas))
+		Public Sub New(Document As VelmeMex.Documents.Document, project As ElectricalProject, listPinakes As VelmeMex.TSystem.ComponentModel.ExtendedList(Of Elements.Pinakas))
 			MyBase.New("", PageOrientations.Portrait, PaperSizes.A4)
 			Title = _strings.LocalizedString("Title")
 			_project = project
@@ -75,9 +75,9 @@ Namespace Reports
 			Next
 		End Sub
 
-		Private Function GetBodyTable(p As Pinakas) As Table
+		Private Function GetBodyTable(p As Pinakas) As VelmeMex.Documents.Table
 
-			Dim BodyTable As Table = New Table(PageNetWidth, {3, 15, 30, 7, 20, 25}) With
+			Dim BodyTable As VelmeMex.Documents.Table = New VelmeMex.Documents.Table(PageNetWidth, {3, 15, 30, 7, 20, 25}) With
 				{.Cell_ActiveStyle = _doc.GetStyle("ExtraSmall"),
 				.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center,
 				.Cell_ActiveBackColor = Document.ReportTableHeaderColor}
@@ -124,7 +124,7 @@ Namespace Reports
 			Return BodyTable
 		End Function
 
-		Private Function GetHeaderTable(p As Pinakas) As Table
+		Private Function GetHeaderTable(p As Pinakas) As VelmeMex.Documents.Table
 			' Titles and values are paired by index, so both arrays must keep the same order and
 			' length.
 			Dim titles() As String = {

@@ -48,7 +48,7 @@ Namespace Reports
         ''' Content is cleared first, so calling this again rebuilds the report instead of appending
         ''' a second copy.
         ''' </summary>
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             Content.Clear()
             InitializeHeaderFooter()
             Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, MyBase.Title, _strings.LocalizedString("Project"), $"{_RS.Office} {_project.FullName}"))

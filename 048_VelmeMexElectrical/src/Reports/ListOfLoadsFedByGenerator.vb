@@ -36,7 +36,7 @@ Public Class ListOfLoadsFedByGenerator : Inherits Documents.Section
     ''' Rebuilds the whole section from the project's current absorbed-power data. It can be called
     ''' again because it starts by clearing earlier content.
     ''' </summary>
-    Public Sub FillContent()
+    Public Sub FillContent() Implements Documents.IDeferredProduction.FillContent
         ' Without this, a second fill would append a second copy of every table.
         Me.Content.Clear()
         Me.InitializeHeaderFooter()

@@ -31,7 +31,7 @@ Namespace Reports
             _RS = project.ReportSettings
             _listPinakes = pinakes
         End Sub
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Content is cleared first, so calling FillContent again rebuilds the section instead
             ' of appending a second copy.
             Content.Clear()

@@ -41,7 +41,7 @@ Namespace Reports
             _listPinakes = PinakesSelection
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first keeps repeated fills from stacking duplicate tables.
             Content.Clear()
             InitializeHeaderFooter()

@@ -14,7 +14,7 @@ Namespace Reports
         Dim _RS As VelmeMex.Reports.Settings, _project As ElectricalProject
         Dim _listPinakes As TSystem.ComponentModel.ExtendedList(Of Pinakas)
 
-        Event FillStatusChanged(status As Documents.IDeferredProduction.FillStatus, e As Object) Implements Documents.IDeferredProduction.FillStatusChanged
+        Event FillStatusChanged As Documents.IDeferredProduction.FillStatusChangedEventHandler Implements Documents.IDeferredProduction.FillStatusChanged
 
         Sub New(Document As Document, project As ElectricalProject, listPinakes As TSystem.ComponentModel.ExtendedList(Of Pinakas))
             ' The title starts empty and is set once the localized strings are available.
@@ -33,7 +33,7 @@ Namespace Reports
         Public Sub SetPinakesSelection(PinakesSelection As TSystem.ComponentModel.ExtendedList(Of Pinakas)) Implements UI.IReportWithPinakesSelection.SetPinakesSelection
             _listPinakes = PinakesSelection
         End Sub
-        Public Sub FillContent()
+        Public Sub FillContent() Implements Documents.IDeferredProduction.FillContent
             ' Clearing first lets FillContent run again without stacking a second copy of the
             ' report.
             Me.Content.Clear()

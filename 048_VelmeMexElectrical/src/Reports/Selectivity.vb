@@ -69,7 +69,7 @@ Namespace Reports
         ''' Content is cleared first, so a second call rebuilds the section instead of appending to
         ''' it. With no panels, only the title bookmark is left.
         ''' </summary>
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             Dim Page As String = Applications.SimpleLocalization.L("Page", "Σελίδα")
             Dim [Of] As String = Applications.SimpleLocalization.L("of", "από")
             Content.Clear()

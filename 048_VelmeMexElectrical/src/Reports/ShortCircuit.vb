@@ -70,7 +70,7 @@ Namespace Reports
             MyBase.OddPageFooter = Nothing
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             Dim Page As String = Applications.SimpleLocalization.L("Page", "Σελίδα")
             Dim [Of] As String = Applications.SimpleLocalization.L("of", "από")
             Content.Clear()

@@ -99,7 +99,7 @@ Namespace Reports
         ''' <summary>
         ''' Γεμίζει το περιεχόμενο του reporting που εκτυπώνει ο μονογραμμικός
         ''' </summary>
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' The section is rebuilt from scratch on each call. With no panels, only the title
             ' bookmark is added.
             MyBase.Content.Clear()

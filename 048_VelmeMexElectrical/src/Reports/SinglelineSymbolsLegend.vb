@@ -77,7 +77,7 @@ Namespace Reports
 
         'Implementation of interface method
         'lista with symbols to be used to paint legend
-        Private _SymbolsToDocument As New List(Of Symbol)
+        Private _SymbolsToDocument As New List(Of VelmeMex.Electrical.Libraries.Symbol)
         ''' <summary>
         ''' Clearing first makes each call replace the earlier selection. By default it holds all
         ''' boards under the project's PPC node.
@@ -89,13 +89,13 @@ Namespace Reports
         ''' <summary>
         ''' Symbols are kept as given, including any duplicates.
         ''' </summary>
-        Public Sub SetSymbols(symbols As List(Of Symbol))
+        Public Sub SetSymbols(symbols As List(Of VelmeMex.Electrical.Libraries.Symbol))
             _SymbolsToDocument.Clear()
             _SymbolsToDocument.AddRange(symbols)
         End Sub
 
 
-        Private Shared Sub AddMissingSymbols(be As Elements.BusbarElement, Symbols As List(Of Symbol))
+        Private Shared Sub AddMissingSymbols(be As Elements.BusbarElement, Symbols As List(Of VelmeMex.Electrical.Libraries.Symbol))
             For Each Mtr As SwitchgearMaterial In be.Materials
                 If Mtr.LibMaterial Is Nothing Then Continue For
                 'Check for adding mtr's symbol to list of symbols
@@ -110,7 +110,7 @@ Namespace Reports
         ''' Clearing first lets a refill avoid doubling the bookmark and pages. With no exported
         ''' files, only the bookmark remains.
         ''' </summary>
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             Me.Content.Clear()
             Me.Content.Add(New Bookmark($"{_Project.FullName} , {Me.Title}", _Doc.GetStyle(Style.StyleType.Text_Header)))
 
@@ -122,7 +122,7 @@ Namespace Reports
         End Sub
 
 
-        Public Event FillStatusChanged(sender As Object, e As FillStatusEventArgs) Implements IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
 
     End Class

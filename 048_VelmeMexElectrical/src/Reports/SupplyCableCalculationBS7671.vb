@@ -43,7 +43,7 @@ Public Class SupplyCableCalculationBS7671
         _listPinakes = PinakesSelection
     End Sub
 
-    Public Sub FillContent()
+    Public Sub FillContent() Implements IDeferredProduction.FillContent
         ' Clearing first makes a repeated call rebuild the report instead of appending a second
         ' copy.
         Content.Clear()

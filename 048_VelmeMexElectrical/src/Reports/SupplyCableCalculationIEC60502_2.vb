@@ -51,7 +51,7 @@ Namespace Reports
             _listPinakes = PinakesSelection
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Content is cleared first so that repeated calls, for example after
             ' SetPinakesSelection, rebuild the section instead of appending to it.
             Content.Clear()

@@ -50,7 +50,7 @@ Namespace Reports
 
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements VelmeMex.Documents.IDeferredProduction.FillContent
             ' Content is cleared first so FillContent can run again without duplicating every
             ' table.
             Me.Content.Clear()

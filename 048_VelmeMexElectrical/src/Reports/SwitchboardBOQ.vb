@@ -68,15 +68,15 @@ Namespace Reports
                 If p IsNot _listPinakes.LastItem Then Content.Add(New PageBreak)
             Next
         End Sub
-        Private Function GetBodyTable(p As Pinakas) As Table
+        Private Function GetBodyTable(p As Pinakas) As VelmeMex.Documents.Table
 
             ' Five relative widths summing to 100, one per column. The header and every item row
             ' must each add exactly five cells, or later cells shift into the wrong columns.
-            Dim tbl As New Table(PageNetWidth, {3, 67, 10, 10, 10})
+            Dim tbl As New VelmeMex.Documents.Table(PageNetWidth, {3, 67, 10, 10, 10})
             With tbl
                 .Cell_ActiveStyle = _doc.GetStyle("ExtraSmall")
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .Cell_ActiveBackColor = Document.ReportTableHeaderColor
+                .Cell_ActiveBackColor = VelmeMex.Documents.Document.ReportTableHeaderColor
                 .AddCell(_strings("Nr"))
                 .AddCell(_strings("MaterialDescription"))
                 .AddCell(_strings("NominalValue"))
@@ -100,7 +100,7 @@ Namespace Reports
             End With
             Return tbl
         End Function
-        Private Function GetHeaderTable(p As Pinakas) As Table
+        Private Function GetHeaderTable(p As Pinakas) As VelmeMex.Documents.Table
 
             Dim infoNames As String(), infoValues As String()
             infoNames = {L("Project Code-Name", "Κωδικός-Όνομα Έργου"), L("Project Address", "Διεύθυνση Έργου"),
@@ -111,10 +111,10 @@ Namespace Reports
             Return GetHeaderTableForProjectReport(_doc, infoNames, infoValues)
 
         End Function
-        Public Sub InitializeHeaderFooter() Implements IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             Dim page As String = L("Page", "Σελίδα")
             Dim from As String = L("from", "από")
-            InitializeHeaderFooterForProjectReport(_doc, New Image(_RS.LogoForHeader, , True, Style.HorizontalAlignments.Left),
+            InitializeHeaderFooterForProjectReport(_doc, New VelmeMex.Documents.Image(_RS.LogoForHeader, , True, Style.HorizontalAlignments.Left),
                                                    _RS.Footer, _RS.DateToString, _project.FullName, page, from)
 
         End Sub

@@ -57,7 +57,7 @@ Namespace Reports
             MyBase.InitializeHeaderFooterForProjectReport(_Doc, _Logo, _OfficeName, _FooterDate, _ProjectName, strPage, strOf)
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first means that calling this again rebuilds the content instead of adding
             ' a second copy.
             Me.Content.Clear()

@@ -186,7 +186,7 @@ Public Class TransformerSizing
 
     End Function
 
-    Public Sub InitializeHeaderFooter() Implements IDeferredProduction.InitializeHeaderFooter
+    Public Sub InitializeHeaderFooter()
 
         ' These words go into the footer's page numbering, such as "Page 2 from 5".
         Dim PageText As String = VelmeMex.Applications.SimpleLocalization.L("Page", "Σελίδα")
@@ -197,7 +197,7 @@ Public Class TransformerSizing
     End Sub
 
 
-    Public Event FillStatusChanged(IsFilling As Boolean) Implements IDeferredProduction.FillStatusChanged
+    Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
 End Class
 

@@ -33,7 +33,7 @@ Namespace Reports
             _RS = project.ReportSettings
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first lets FillContent run again without duplicating the section.
             Content.Clear()
             ' Header and footer are rebuilt on every fill, so they pick up the current report

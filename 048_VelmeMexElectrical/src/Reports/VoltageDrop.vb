@@ -57,7 +57,7 @@ Namespace Reports
             OddPageHeader = Nothing
             OddPageFooter = Nothing
         End Sub
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             Dim _sPage As String = SimpleLocalization.L("Page", "Σελίδα")
             Dim _sOf As String = SimpleLocalization.L("of", "από")
             Content.Clear()

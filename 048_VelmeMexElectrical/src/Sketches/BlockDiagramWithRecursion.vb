@@ -301,7 +301,7 @@ Public Class BlockDiagramWithRecursion
                 Drawings.Printing.FormFile.AddForm(Document.vdDoc, _BDS.PageSize, fa, _Project.ReportSettings.Logo)
                 ' This reads the bounding box of the whole document. It gives the form size only
                 ' because DrawBlockDiagram has cleared all entities before this runs.
-                Dim bb As Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
+                Dim bb As VelmeMex.Geometry.Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
                 FormW = bb.Width
                 FormH = bb.Height
 
@@ -403,7 +403,7 @@ Public Class BlockDiagramWithRecursion
 
         If AddCable Then
             ' ADD CABLE and DEVICES BETWEEN NODES 
-            Dim cable As Cable = Nothing
+            Dim cable As VelmeMex.Electrical.Elements.Cable = Nothing
             Dim pinakas As Pinakas = TryCast(n, Pinakas)
             Dim CableTopPoint As New Point(mp)
             If pinakas IsNot Nothing Then
@@ -726,7 +726,7 @@ Public Class BlockDiagramWithRecursion
     ''' Draws the cable line. The cable form is written to the left of its midpoint, turned to read
     ''' along the cable, and the enabled values are listed to the right.
     ''' </summary>
-    Private Sub AddCableBetweenNodes(fg As FiguresGroup, cable As Cable, p1 As Point, p2 As Point)
+    Private Sub AddCableBetweenNodes(fg As FiguresGroup, cable As VelmeMex.Electrical.Elements.Cable, p1 As Point, p2 As Point)
         fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", p1.TogPoint, p2.TogPoint, Constants.LineTypes.Solid))
         ' cable name , dU1
 
@@ -970,7 +970,7 @@ Public Class BlockDiagramWithRecursion
         Next
 
 
-        Dim bb As Box = Document.GetBoundingBox()
+        Dim bb As VelmeMex.Geometry.Box = Document.GetBoundingBox()
         ' All string cables end on one vertical line DistanceDx3 right of the widest string.
         Dim maxStringWidth As Double = bb.Right + _IDS.DistanceDx3
         ' With 3 strings, ModuleHeight 10 and DistanceDy3 5, this is 4.5 × 10 + 2 × 5 = 55. The
@@ -1066,7 +1066,7 @@ Public Class BlockDiagramWithRecursion
 
         Next
 
-        Dim bb As Box = Document.GetBoundingBox()
+        Dim bb As VelmeMex.Geometry.Box = Document.GetBoundingBox()
         Dim maxStringWidth As Double = bb.Right + _IDS.DistanceDx3
         ' All MPPT blocks share one height based on InputsPerMPPT. For an MPPT with exactly
         ' InputsPerMPPT = k strings, the strings move down (k - 1)(ModuleHeight + DistanceDy3) +

@@ -491,7 +491,7 @@ Namespace Sketches
                     lgendBl = GetLegendBlock(Pinakas)
 
                     lgendBl.Name = Constants.LegendBlockName
-                    Dim bb As Box = vdUtil.Documents.GetBoundingBox(dc.Document)
+                    Dim bb As VelmeMex.Geometry.Box = vdUtil.Documents.GetBoundingBox(dc.Document)
                     ' The legend goes to the right of the drawing, 1.1 × its width from
                     ' DocumentPosition, with its top at the drawing height. The active layer is
                     ' then set back to Document.

@@ -153,26 +153,26 @@ Namespace Sketches
 			Dim TopRight = TopLeft.PolarRight(itemdata.Width)
 			Dim BottomRight = TopRight.PolarDown(itemdata.Height)
 			Dim BottomLeft = TopLeft.PolarDown(itemdata.Height)
-			Dim pln = Document.CreatePline(True, PenColors.White, 0.5F, "0", {TopLeft.TogPoint(), TopRight.TogPoint(), BottomRight.TogPoint(), BottomLeft.TogPoint()}, Polyline.ClosedFlagArgument.Closed, True, Nothing, Constants.LineTypes.Continuous, 1, "")
+			Dim pln = Document.CreatePline(True, PenColors.White, 0.5F, "0", {TopLeft.TogPoint(), TopRight.TogPoint(), BottomRight.TogPoint(), BottomLeft.TogPoint()}, Polyline.ClosedFlagArgument.Closed, True, Nothing, Drawings.Constants.LineTypes.SOLID, 1, "")
 			pln.FilletRadius(1)
 			fg.AddFigure(pln)
 
 			' Rows sit at fixed offsets of 6, 10, 14 and 18 below the top whatever the box height,
 			' so a BoxHeight below 18 pushes them out of the frame.
 			Dim LeftP1 = TopLeft.PolarDown(6) : Dim RightP1 = TopRight.PolarDown(6)
-			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP1.TogPoint(), RightP1.TogPoint(), Constants.LineTypes.Continuous))
+			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP1.TogPoint(), RightP1.TogPoint(), Drawings.Constants.LineTypes.SOLID))
 			Dim LeftP2 = TopLeft.PolarDown(10) : Dim RightP2 = TopRight.PolarDown(10)
-			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP2.TogPoint(), RightP2.TogPoint(), Constants.LineTypes.Continuous))
+			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP2.TogPoint(), RightP2.TogPoint(), Drawings.Constants.LineTypes.SOLID))
 			Dim LeftP3 = TopLeft.PolarDown(14) : Dim RightP3 = TopRight.PolarDown(14)
-			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP3.TogPoint(), RightP3.TogPoint(), Constants.LineTypes.Continuous))
+			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP3.TogPoint(), RightP3.TogPoint(), Drawings.Constants.LineTypes.SOLID))
 			Dim LeftP4 = TopLeft.PolarDown(18) : Dim RightP4 = TopRight.PolarDown(18)
-			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP4.TogPoint(), RightP4.TogPoint(), Constants.LineTypes.Continuous))
+			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", LeftP4.TogPoint(), RightP4.TogPoint(), Drawings.Constants.LineTypes.SOLID))
 
 			Dim MiddleP1 = LeftP1.Middle(RightP1) : Dim MiddleP2 = LeftP2.Middle(RightP2)
 			Dim MiddleP3 = LeftP3.Middle(RightP3) : Dim MiddleP4 = LeftP4.Middle(RightP4)
 			' The middle line splits the value rows into two columns, and each value is centred in
 			' its half-row.
-			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", MiddleP1.TogPoint(), MiddleP4.TogPoint(), Constants.LineTypes.Continuous))
+			fg.AddFigure(Document.CreateLine(True, PenColors.White, 0, "0", MiddleP1.TogPoint(), MiddleP4.TogPoint(), Drawings.Constants.LineTypes.SOLID))
 
 			Dim txth1 = _EDS.DeviceNameTextHeight
 			Dim txth2 = _EDS.DevicePropertiesTextHeight
@@ -200,8 +200,8 @@ Namespace Sketches
 				Dim g4 = g3.Polar(0, _EDS.BoxHeight / 4)
 				Dim g5 = g2.Polar(Down, _EDS.DeviceNameTextHeight * 2)
 
-				fg.AddFigure(Document.CreateLine(True, PenColors.BlueSky, 0, "0", g1, g2, Constants.LineTypes.Continuous))
-				fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {g3, g2, g4}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.Continuous, 1, ""))
+				fg.AddFigure(Document.CreateLine(True, PenColors.BlueSky, 0, "0", g1, g2, Drawings.Constants.LineTypes.SOLID))
+				fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {g3, g2, g4}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 				fg.AddFigure(Document.CreateMultilineText(True, $"{_Strings.LocalizedString("ToTransformerSet")}: {trafo.ShortName}{vbNewLine}{_Strings.LocalizedString("ToDistributionSwitchBoard")}: {trafo.Pinakas.ShortName}", g5, _EDS.DeviceNameTextHeight, _EDS.BoxWidth, 0, PenColors.BlueSky, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVTop, "0"))
 			Else
 				Dim atraNames As New Dictionary(Of String, String) From {
@@ -348,11 +348,11 @@ Namespace Sketches
 			End If
 
 			Dim pm1 = p1a.Middle(p4) : Dim _pm11 = pm1.PolarUp(1) : Dim _pm12 = pm1.PolarDown(1) : Dim _pm13 = pm1.PolarRight(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.Continuous, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 			Dim pm2 = p2.Middle(p22) : Dim _pm21 = pm2.PolarLeft(1) : Dim _pm22 = pm2.PolarRight(1) : Dim _pm23 = pm2.PolarDown(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.Continuous, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p4.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.Continuous, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p4.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 
 			If cable IsNot Nothing Then
 				Dim text = $"{cable.Form}{vbNewLine}L = {cable.Length:N2} m  ΔU = {cable.DU:N2} %"
@@ -379,11 +379,11 @@ Namespace Sketches
 			Dim _pm11 = pm1.PolarUp(1)
 			Dim _pm12 = pm1.PolarDown(1)
 			Dim _pm13 = pm1.PolarRight(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.Continuous, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 			Dim pm2 = p2.Middle(p22)
 			Dim _pm21 = pm2.PolarLeft(1) : Dim _pm22 = pm2.PolarRight(1) : Dim _pm23 = pm2.PolarDown(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.Continuous, 1, ""))
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p1b.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.Continuous, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p1b.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 		End Sub
 
 		' Returns topleft point of the node box
@@ -513,7 +513,7 @@ Namespace Sketches
 			For Each F In _Project.Building.Floors_SortedByElevation
 				' Levels are stacked Dy_Bet_Level apart in elevation order, not scaled to the real
 				' elevations.
-				Document.CreateLine(True, PenColors.ByLayer, 1, "EPIPEDA", lineStartP, lineEndP, Constants.LineTypes.Continuous)
+				Document.CreateLine(True, PenColors.ByLayer, 1, "EPIPEDA", lineStartP, lineEndP, Drawings.Constants.LineTypes.SOLID)
 				Dim tx = Document.CreateText(True, F.NameAndElevation, lineStartP.Polar(Up, 1), _Project.ElectricalRiserSettings.LevelNameTextHeight, 0, PenColors.ByLayer, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVBottom, "EPIPEDA", 0)
 				Dim p1 = New gPoint(lineStartP)
 				' Stored points sit one label height above the line, and the left one also clears

@@ -574,7 +574,7 @@ Namespace Sketches
                     FormFile.AddForm(Document.vdDoc, _ERS.PageSize, fa, _Project.ReportSettings.Logo)
                     ' The form is drawn just after ClearEntities and before anything else, so this
                     ' bounding box holds only the form.
-                    Dim bb As Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
+                    Dim bb As VelmeMex.Geometry.Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
                     FormW = bb.Width
                     FormH = bb.Height
             End Select

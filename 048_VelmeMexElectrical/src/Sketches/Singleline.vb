@@ -1528,7 +1528,7 @@ Public Class Singleline
         Return result
     End Function
 
-    Public Function SaveSymbolsLegendToFiles(ByVal symbols As List(Of Symbol), ByVal project As ElectricalProject, ByVal fileExtension As String, Optional ByVal DWGVersion As VelmeMex.Drawings.Constants.AutoCADVersions = VelmeMex.Drawings.Constants.AutoCADVersions.VdACAD2013) As IEnumerable(Of String)
+    Public Function SaveSymbolsLegendToFiles(ByVal symbols As List(Of Symbol), ByVal project As ElectricalProject, ByVal fileExtension As String, Optional ByVal DWGVersion As VelmeMex.Drawings.Constants.AutoCADVersions = VelmeMex.Drawings.Constants.AutoCADVersions.DWG2013) As IEnumerable(Of String)
         Dim tables As List(Of Table) = ToTables(symbols.ToList)
         Dim result As New List(Of String)
         For i As Integer = 0 To tables.Count - 1

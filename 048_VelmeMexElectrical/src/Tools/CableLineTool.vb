@@ -31,11 +31,11 @@ Namespace Tools
 ''' change per activation.
 ''' </summary>
 Class CableLineTool
-    Implements ITool
+    Implements Architectural.Tools.ITool
 
-    Public Event UndoableCommand(ByVal Command As Undo.Command) Implements ITool.UndoableCommand
-    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
-    Public Event Deactivate(ByVal Selection As List(Of Element)) Implements ITool.Deactivate
+    Public Event UndoableCommand(ByVal Command As Undo.Command) Implements Architectural.Tools.ITool.UndoableCommand
+    Public Event UpdateVisualisedToolset As Architectural.Tools.ITool.UpdateVisualisedToolsetEventHandler Implements Architectural.Tools.ITool.UpdateVisualisedToolset
+    Public Event Deactivate(ByVal Selection As List(Of Element)) Implements Architectural.Tools.ITool.Deactivate
 
     Private _MouseCursor As CursorType = CursorType.CURSOR_CROSS
     Private _StatusLabel As System.Windows.Forms.Label
@@ -92,7 +92,7 @@ Class CableLineTool
     ''' Element lists are built here from the active floor. Apart from the cable lines appended in
     ''' AddCableLine, later additions or removals are picked up only on the next activation.
     ''' </summary>
-    Public Sub Activate(Optional ByVal Args As Object = Nothing) Implements ITool.Activate
+    Public Sub Activate(Optional ByVal Args As Object = Nothing) Implements Architectural.Tools.ITool.Activate
         _Rooms = _Project.Building.GetRooms(_Project.Building.ActiveFloor)
         _RoomInfo = GetRoomInfo(_Rooms)
         _Symbols = New List(Of eSymbol)
@@ -227,7 +227,7 @@ Class CableLineTool
         Return lInfo
     End Function
 
-    Public Sub DeactivateTool() Implements ITool.DeactivateTool
+    Public Sub DeactivateTool() Implements Architectural.Tools.ITool.DeactivateTool
         Reset()
         RaiseEvent Deactivate(Nothing)
     End Sub
@@ -307,7 +307,7 @@ Class CableLineTool
     End Function
 
 
-    Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
+    Public ReadOnly Property ContextMenu As ContextMenuStrip Implements Architectural.Tools.ITool.ContextMenu
         Get
             Return _ContextMenu
         End Get
@@ -323,7 +323,7 @@ Class CableLineTool
         End Get
     End Property
 
-    Public ReadOnly Property Name As String Implements ITool.Name
+    Public ReadOnly Property Name As String Implements Architectural.Tools.ITool.Name
         Get
             Return NameOf(CableLineTool)
         End Get
@@ -395,7 +395,7 @@ Class CableLineTool
         Return tSet
     End Function
 
-    Private ReadOnly Property Toolset As Toolset Implements ITool.Toolset
+    Private ReadOnly Property Toolset As Toolset Implements Architectural.Tools.ITool.Toolset
         Get
             Return _Toolset
         End Get
@@ -405,7 +405,7 @@ Class CableLineTool
     ''' Keys are compared in lower case. Mode keys switch the drawing mode. Style keys update both
     ''' the project tool settings, read again on activation, and the template cable.
     ''' </summary>
-    Public Sub UpdateMyToolset(ByVal toolkey As String, ByVal e As ToolStateChangedEventArgs) Implements ITool.UpdateMyToolset
+    Public Sub UpdateMyToolset(ByVal toolkey As String, ByVal e As ToolStateChangedEventArgs) Implements Architectural.Tools.ITool.UpdateMyToolset
         Toolset.UpdateToolState(toolkey, e)
         Dim Value = Toolset.GetToolValue(toolkey, e)
         ' A tool without a value is ignored.
@@ -455,7 +455,7 @@ Class CableLineTool
         End If
     End Sub
 
-    Public Sub Action(cmd As String, arg As Object) Implements ITool.Action
+    Public Sub Action(cmd As String, arg As Object) Implements Architectural.Tools.ITool.Action
         Select Case cmd.ToLowerInvariant
             Case "ShowRoomGraph"
             Case "cablelineselectpenwidth"
@@ -733,7 +733,7 @@ Class CableLineTool
         Next
     End Sub
 
-    Public Sub MouseDown(e As MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseDown
+    Public Sub MouseDown(e As MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseDown
     End Sub
 
 
@@ -741,7 +741,7 @@ Class CableLineTool
     ''' The right button belongs to the context menu. Clicks while a context menu is open, or during
     ''' a view action, are ignored.
     ''' </summary>
-    Public Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseUp
+    Public Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseUp
         If e.Button = MouseButtons.Right Then Exit Sub
         If Editor2D.ContextMenuVisible Then Exit Sub
         If ViewAction Then Exit Sub
@@ -1125,7 +1125,7 @@ Class CableLineTool
     ''' Draws nothing during view actions. When hovering a suggestion, the whole suggested polyline
     ''' is drawn in place of the rubber-band preview.
     ''' </summary>
-    Public Function ActionDraw(sender As Object, action As Object, isHideMode As Boolean, ByRef cancel As Boolean) As ActionDrawResult Implements ITool.ActionDraw
+    Public Function ActionDraw(sender As Object, action As Object, isHideMode As Boolean, ByRef cancel As Boolean) As ActionDrawResult Implements Architectural.Tools.ITool.ActionDraw
         If Not ViewAction Then
             Dim act As ActionManager = action
             Dim pFigures As New List(Of vdFigure)
@@ -1719,7 +1719,7 @@ Class CableLineTool
     ''' <summary>
     ''' Escape without modifiers does the same as DeactivateTool.
     ''' </summary>
-    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As Keys) Implements ITool.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As Keys) Implements Architectural.Tools.ITool.ProcessKeyStroke
         If Not lAlt And Not lCtrl And Not lShift And KeyCode = Keys.Delete Then
             Delete()
         ElseIf Not lAlt And Not lCtrl And Not lShift And KeyCode = Keys.Escape Then
@@ -1996,7 +1996,7 @@ Class CableLineTool
     ''' Returns the keys of visible, enabled tools in lower case, so tools hidden in the vertex
     ''' modes are not offered.
     ''' </summary>
-    Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
+    Public ReadOnly Property CommandSet As List(Of String) Implements Architectural.Tools.ITool.CommandSet
         Get
             Dim ret As New List(Of String)
             For Each t In Toolset.GetTools(True, True, True)
@@ -2010,7 +2010,7 @@ Class CableLineTool
     ''' Removes the sketch from the model but keeps _SuggestedPath, so its area still accepts a
     ''' click.
     ''' </summary>
-    Public Sub ClearActionDrawFigures() Implements ITool.ClearActionDrawFigures
+    Public Sub ClearActionDrawFigures() Implements Architectural.Tools.ITool.ClearActionDrawFigures
         If _SuggestedPath IsNot Nothing Then
             For Each f In _SuggestedPath.Figures
                 document.Model.Entities.RemoveItem(f)
@@ -2025,7 +2025,7 @@ Class CableLineTool
     ''' selection shares one panel: first the feeder, then each circuit as single-line number and
     ''' load name.
     ''' </summary>
-    Public Sub InitializePropertyGrid(pg As VelmeMex.WindowsForms.XPropertyGrid, Selection As List(Of Element)) Implements ITool.InitializePropertyGrid
+    Public Sub InitializePropertyGrid(pg As VelmeMex.WindowsForms.XPropertyGrid, Selection As List(Of Element)) Implements Architectural.Tools.ITool.InitializePropertyGrid
         Dim Props As New List(Of String)
         If Selection.Count = 1 Then Props.Add("Name")
         Props.AddRange(New String() {"Color", "PenWidth", "LineType", "LineTypeScale", "Elevation", "CableLength", "TotalCableLength", "TagVisible", "Tag", "TagTextHeight", "Pinakas", "Circuit"})
@@ -2073,13 +2073,13 @@ Class CableLineTool
         pg.Properties("Circuit").ValueType = GetType(Circuit)
     End Sub
 
-    Public Sub PrefilterCommand(cmd As Undo.Command) Implements ITool.PrefilterCommand
+    Public Sub PrefilterCommand(cmd As Undo.Command) Implements Architectural.Tools.ITool.PrefilterCommand
     End Sub
 
-    Public Sub MouseLeave(e As EventArgs, ByRef cancel As Boolean) Implements ITool.MouseLeave
+    Public Sub MouseLeave(e As EventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseLeave
     End Sub
 
-    Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
+    Public ReadOnly Property TypeOfElementsCreated As Type Implements Architectural.Tools.ITool.TypeOfElementsCreated
         Get
             Return GetType(CableLine)
         End Get

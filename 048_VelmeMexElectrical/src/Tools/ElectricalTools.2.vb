@@ -287,12 +287,12 @@ Partial Public Class ElectricalTools
     ''' <summary>
     ''' Gets/Sets/A Label that is used to display information about the status of the dimensioning operations
     ''' </summary>
-    Public Property StatusLabel As Label Implements VelmeMex.Architectural.Tools.IEditingTools.StatusLabel
+    Public Property StatusLabel As System.Windows.Forms.Label Implements VelmeMex.Architectural.Tools.IEditingTools.StatusLabel
         Get
             ' Returns whatever label was last assigned, or Nothing if none was.
             Return _StatusLabel
         End Get
-        Set(ByVal Value As Label)
+        Set(ByVal Value As System.Windows.Forms.Label)
             _StatusLabel = Value
         End Set
     End Property
@@ -301,6 +301,13 @@ Partial Public Class ElectricalTools
     ''' Gets/Sets/A Tooltip object to be used with this tool for showing short tooltips
     ''' </summary>
     Public Property ToolTip As Architectural.UI.Tooltip Implements VelmeMex.Architectural.Tools.IEditingTools.ToolTip
+        Get
+            Return _ToolTip
+        End Get
+        Set(value As Architectural.UI.Tooltip)
+            _ToolTip = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Retrieve a list with the module-specific commands not listed in the <see cref="Tools"/> 

@@ -116,7 +116,7 @@ Partial Public Class ElectricalTools
                 ' toolset with only the Model tab.
                 If symbol.LibSymbol IsNot Nothing Then
                     Dim symbolName As String = SymbolTool.ToolName(symbol)
-                    Dim symTool As ITool = Nothing
+                    Dim symTool As Architectural.Tools.ITool = Nothing
                     RaiseEvent GetTool(symbolName, symTool)
                     Return DirectCast(symTool, SymbolTool).SelectedSymbolToolset(symbol)
                 Else
@@ -126,27 +126,27 @@ Partial Public Class ElectricalTools
                     Return T
                 End If
             Case TypeOf Element Is CableLine
-                Dim T As ITool = Nothing
+                Dim T As Architectural.Tools.ITool = Nothing
                 RaiseEvent GetTool("CableLineTool", T)
                 Return DirectCast(T, CableLineTool).SelectedCableLineToolset(DirectCast(Element, CableLine))
             Case TypeOf Element Is PVStringFloorPlan
-                Dim T As ITool = Nothing
+                Dim T As Architectural.Tools.ITool = Nothing
                 RaiseEvent GetTool("PV_StringTool", T)
                 Return DirectCast(T, PV_StringTool).SelectedPvStringToolset()
             Case TypeOf Element Is Inverter_Symbol
-                Dim T As ITool = Nothing
+                Dim T As Architectural.Tools.ITool = Nothing
                 RaiseEvent GetTool("PV_InverterTool", T)
                 Return T.Toolset
             Case TypeOf Element Is Battery_Symbol
-                Dim T As ITool = Nothing
+                Dim T As Architectural.Tools.ITool = Nothing
                 RaiseEvent GetTool("PV_BatteryTool", T)
                 Return T.Toolset
             Case TypeOf Element Is PVArray_Symbol
-                Dim T As ITool = Nothing
+                Dim T As Architectural.Tools.ITool = Nothing
                 RaiseEvent GetTool("PV_ArrayTool", T)
                 Return T.Toolset
             Case TypeOf Element Is SymbolsLegend
-                Dim T As ITool = Nothing
+                Dim T As Architectural.Tools.ITool = Nothing
                 RaiseEvent GetTool("symbolslegendtool", T)
                 ' The legend toolset is validated before it is returned.
                 T.Toolset.Validate()
@@ -157,8 +157,8 @@ Partial Public Class ElectricalTools
 
     End Function
 
-    Public Function CreateTool(Toolname As String) As ITool Implements IEditingTools.CreateTool
-        Dim dict As New Dictionary(Of String, Func(Of ITool)) From {
+    Public Function CreateTool(Toolname As String) As Architectural.Tools.ITool Implements IEditingTools.CreateTool
+        Dim dict As New Dictionary(Of String, Func(Of Architectural.Tools.ITool)) From {
             {"cablelinetool", Function() New CableLineTool(_VDControl, _project, _StatusLabel)},
             {"pv_stringtool", Function() New PV_StringTool(_VDControl, _project, _StatusLabel)},
             {"pv_batterytool", Function() New SymbolTool(_VDControl, _project, _StatusLabel, Toolname)},
@@ -192,8 +192,8 @@ Partial Public Class ElectricalTools
 
     End Function
 
-    Private Function GetAppSpecificTool(Toolname As String) As ITool
-        Dim Tool As ITool = Nothing
+    Private Function GetAppSpecificTool(Toolname As String) As Architectural.Tools.ITool
+        Dim Tool As Architectural.Tools.ITool = Nothing
         RaiseEvent GetTool(Toolname, Tool)
         Return Tool
     End Function
@@ -277,7 +277,7 @@ Partial Public Class ElectricalTools
         ' With one element, or elements all of one type, the property grid is delegated to the
         ' tool for that type. Mixed selections get only the shared properties built below.
         If Selection.Count = 1 OrElse AllSelectionsTheSameType Then
-            Dim Tool As ITool = Nothing
+            Dim Tool As Architectural.Tools.ITool = Nothing
             If TypeOf (Selection(0)) Is eSymbol Then
                 Dim newSelectedSymbol As eSymbol = DirectCast(Selection(0), eSymbol)
                 Dim SymbolName As String = SymbolTool.ToolName(newSelectedSymbol)

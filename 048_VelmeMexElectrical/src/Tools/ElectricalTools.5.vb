@@ -240,7 +240,7 @@ Partial Public Class ElectricalTools
                 frmBrowseSymbols.Text = _Strings.LocalizedString("GroupElectricalDrawings")
                 If frmBrowseSymbols.ShowDialog(category) = DialogResult.OK Then
                     Dim SBbackup As String = StatusLabel.Text
-                    Dim S As Symbol = frmBrowseSymbols.SelectedSymbol
+                    Dim S As VelmeMex.Electrical.Libraries.Symbol = frmBrowseSymbols.SelectedSymbol
 
                     If S IsNot Nothing Then
                         Dim filename As String = S.BlockFullPath
@@ -349,6 +349,13 @@ Partial Public Class ElectricalTools
         Return combo
     End Function
     Public Property ProjectTree As TreeView Implements IEditingTools.ProjectTree
+        Get
+            Return _ProjectTree
+        End Get
+        Set(value As TreeView)
+            _ProjectTree = value
+        End Set
+    End Property
 
 End Class
 

@@ -94,7 +94,7 @@ Namespace Tools
                     Else
                         sym.Pinakas = Nothing
                     End If
-                    Dim itool As ITool = Nothing
+                    Dim itool As Architectural.Tools.ITool = Nothing
                     RaiseEvent GetTool(SymbolTool.ToolName(sym), itool)
                     Dim stool = CType(itool, SymbolTool)
                     RaiseEvent UpdateVisualizedToolset(stool.SelectedSymbolToolset(CType(l, eSymbol)), False)
@@ -341,7 +341,7 @@ Namespace Tools
             Return l
         End Function
 
-        Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements ITool.UpdateMyToolset
+        Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements IEditingTools.UpdateMyToolset
             solarTools.UpdateMyToolset(e)
         End Sub
 

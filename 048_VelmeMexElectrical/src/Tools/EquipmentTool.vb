@@ -45,13 +45,13 @@ Namespace Tools
 ''' click adds one symbol; in any other mode clicks only collect points in _Points.
 ''' </summary>
 Friend Class EquipmentTool
-    Implements ITool
+    Implements Architectural.Tools.ITool
 
 #Region "Fields"
 
     Private _MouseCursor As CursorType = CursorType.DrawEquipment
     Private _Name As String
-    Private _StatusLabel As Label
+    Private _StatusLabel As System.Windows.Forms.Label
 
     Private document As VectorDraw.Professional.vdObjects.vdDocument
     Private _vd As vdControls.vdFramedControl
@@ -94,7 +94,7 @@ Friend Class EquipmentTool
     ''' _Strings must be loaded before InitializeToolset and InitializeContextMenu run, because both
     ''' read localized captions from it.
     ''' </summary>
-    Public Sub New(vd As vdControls.vdFramedControl, Project As ElectricalProject, Type As ElementType, StatusLabel As Label, toolName As String)
+    Public Sub New(vd As vdControls.vdFramedControl, Project As ElectricalProject, Type As ElementType, StatusLabel As System.Windows.Forms.Label, toolName As String)
         _Name = toolName
         _Type = Type
         _project = Project
@@ -114,7 +114,7 @@ Friend Class EquipmentTool
     ''' inverter previews are kept from their first activation, but a new PV array preview is built
     ''' on every activation.
     ''' </summary>
-    Public Sub Activate(Optional Args As Object = Nothing) Implements ITool.Activate
+    Public Sub Activate(Optional Args As Object = Nothing) Implements Architectural.Tools.ITool.Activate
         _StatusLabel.Text = _Strings.LocalizedString("CreateNewPV_String")
         _Points.Clear()
 
@@ -150,7 +150,7 @@ Friend Class EquipmentTool
     ''' Clearing _ContextMenuIsVisible here keeps the next MouseUp from being swallowed after the
     ''' menu was dismissed through Cancel.
     ''' </summary>
-    Public Sub Reset() Implements ITool.Reset
+    Public Sub Reset() Implements Architectural.Tools.ITool.Reset
         _StatusLabel.Text = _Strings.LocalizedString("CreateNewPV_String")
         SetCursor(CursorType.Create)
         _Points.Clear()
@@ -290,7 +290,7 @@ Friend Class EquipmentTool
         If pg.Properties.ContainsKey("PVStrings_Names") Then
             With pg.Properties("PVStrings_Names")
                 .Category = "Cat_General"
-                .ButtonImage = Utils.GetImage("electrical\PV_String.png")
+                .ButtonImage = VelmeMex.Imaging.Utils.GetImage("electrical\PV_String.png")
                 .EditorType = EditorTypes.Button
 
             End With
@@ -299,7 +299,7 @@ Friend Class EquipmentTool
 
         If pg.Properties.ContainsKey("ModelName") Then
             With pg.Properties("ModelName")
-                .ButtonImage = Utils.GetImage(imageName)
+                .ButtonImage = VelmeMex.Imaging.Utils.GetImage(imageName)
                 .EditorType = EditorTypes.Button
 
             End With
@@ -309,7 +309,7 @@ Friend Class EquipmentTool
         If pg.Properties.ContainsKey("ModelFamily") Then
             With pg.Properties("ModelFamily")
 
-                .ButtonImage = Utils.GetImage("common\PDF.png")
+                .ButtonImage = VelmeMex.Imaging.Utils.GetImage("common\PDF.png")
                 .EditorType = EditorTypes.Button
 
             End With
@@ -322,7 +322,7 @@ Friend Class EquipmentTool
 
 
 
-    Public Sub PrefilterCommand(cmd As Command) Implements ITool.PrefilterCommand
+    Public Sub PrefilterCommand(cmd As Command) Implements Architectural.Tools.ITool.PrefilterCommand
 
     End Sub
 
@@ -335,26 +335,26 @@ Friend Class EquipmentTool
 #End Region
 #Region "Private Functions"
 
-    Public Sub ClearActionDrawFigures() Implements ITool.ClearActionDrawFigures
+    Public Sub ClearActionDrawFigures() Implements Architectural.Tools.ITool.ClearActionDrawFigures
 
     End Sub
 
 #End Region
-#Region "ITool Interface"
+#Region "Architectural.Tools.ITool Interface"
 
-    Public ReadOnly Property Name As String Implements ITool.Name
+    Public ReadOnly Property Name As String Implements Architectural.Tools.ITool.Name
         Get
             Return _Name
         End Get
     End Property
 
 
-    Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
+    Public ReadOnly Property CommandSet As List(Of String) Implements Architectural.Tools.ITool.CommandSet
         Get
             Return New List(Of String)
         End Get
     End Property
-    Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
+    Public ReadOnly Property ContextMenu As ContextMenuStrip Implements Architectural.Tools.ITool.ContextMenu
         Get
             Return _ContextMenu
         End Get
@@ -372,17 +372,17 @@ Friend Class EquipmentTool
 
     End Property
 
-    Public ReadOnly Property TypeOfElementsCreated As System.Type Implements ITool.TypeOfElementsCreated
+    Public ReadOnly Property TypeOfElementsCreated As System.Type Implements Architectural.Tools.ITool.TypeOfElementsCreated
         Get
             Return GetType(Equipment_Symbol)
         End Get
     End Property
-    Public Sub SetDocument(document As VectorDraw.Professional.vdObjects.vdDocument) Implements ITool.SetDocument
+    Public Sub SetDocument(document As VectorDraw.Professional.vdObjects.vdDocument) Implements Architectural.Tools.ITool.SetDocument
         Me.document = document
     End Sub
 
 
-    Public Sub MouseLeave(e As EventArgs, ByRef cancel As Boolean) Implements ITool.MouseLeave
+    Public Sub MouseLeave(e As EventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseLeave
 
     End Sub
 
@@ -417,7 +417,7 @@ Friend Class EquipmentTool
         End If
     End Sub
 
-    ReadOnly Property Toolset As Toolset Implements ITool.Toolset
+    ReadOnly Property Toolset As Toolset Implements Architectural.Tools.ITool.Toolset
         Get
             Return _Toolset
         End Get
@@ -433,10 +433,10 @@ Friend Class EquipmentTool
 #End Region
 
 #Region "Messages functions"
-    Public Sub Action(cmd As String, arg As Object) Implements ITool.Action
+    Public Sub Action(cmd As String, arg As Object) Implements Architectural.Tools.ITool.Action
 
     End Sub
-    Public Sub Delete() Implements ITool.Delete
+    Public Sub Delete() Implements Architectural.Tools.ITool.Delete
 
 
     End Sub
@@ -547,7 +547,7 @@ Friend Class EquipmentTool
     ''' <summary>
     ''' Placement happens on MouseUp. MouseDown changes nothing.
     ''' </summary>
-    Public Sub MouseDown(e As MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseDown
+    Public Sub MouseDown(e As MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseDown
 
         If _ContextMenuIsVisible Then
             Exit Sub
@@ -563,7 +563,7 @@ Friend Class EquipmentTool
     ''' The first button release after the context menu was shown is swallowed, so the click that
     ''' dismisses the menu does not also place a symbol.
     ''' </summary>
-    Public Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseUp
+    Public Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseUp
 
         If _ContextMenuIsVisible Then
             _ContextMenuIsVisible = False
@@ -626,7 +626,7 @@ Friend Class EquipmentTool
     ''' Runs while the cursor moves. It draws the preview symbol at the current point and shows that
     ''' point's description in the status label.
     ''' </summary>
-    Public Function ActionDraw(sender As Object, action As Object, isHideMode As Boolean, ByRef cancel As Boolean) As ActionDrawResult Implements ITool.ActionDraw
+    Public Function ActionDraw(sender As Object, action As Object, isHideMode As Boolean, ByRef cancel As Boolean) As ActionDrawResult Implements Architectural.Tools.ITool.ActionDraw
         If ViewAction Then Return ActionDrawResult.Empty
         Dim act As BaseAction = CType(action, VectorDraw.Professional.Actions.ActionManager)
         Dim pt1 As aPoint = GetCurrentPoint(act)
@@ -641,7 +641,7 @@ Friend Class EquipmentTool
     ''' OrthoPoint carries the action's ortho constraint into the point, expressed in the building's
     ''' length unit. The document tooltip is cleared on every call.
     ''' </summary>
-    Public Function GetCurrentPoint(act As BaseAction) As aPoint Implements ITool.GetCurrentPoint
+    Public Function GetCurrentPoint(act As BaseAction) As aPoint Implements Architectural.Tools.ITool.GetCurrentPoint
 
 
         document.ToolTipText = ""
@@ -715,7 +715,7 @@ Friend Class EquipmentTool
         _CMCancel = New ToolStripMenuItem(_Strings.LocalizedString("Cancel"))
         _ContextMenu.Items.Add(_CMCancel)
 
-        _CMArrow = New ToolStripMenuItem(_Strings.LocalizedString("Select"), Utils.GetImage("Cursors\black_arrow_16.png"))
+        _CMArrow = New ToolStripMenuItem(_Strings.LocalizedString("Select"), VelmeMex.Imaging.Utils.GetImage("Cursors\black_arrow_16.png"))
         _ContextMenu.Items.Add(_CMArrow)
 
         '     Add handlers
@@ -725,7 +725,7 @@ Friend Class EquipmentTool
 
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements ITool.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements Architectural.Tools.ITool.ProcessKeyStroke
 
         ' Delete and Escape act only without Alt, Ctrl or Shift.
         If Not lAlt And Not lCtrl And Not lShift And KeyCode = Keys.Delete Then
@@ -867,11 +867,11 @@ Friend Class EquipmentTool
 
 #End Region
 
-    Public Event UndoableCommand(cmd As Command) Implements ITool.UndoableCommand
+    Public Event UndoableCommand(cmd As Command) Implements Architectural.Tools.ITool.UndoableCommand
 
-    Public Event UpdateVisualisedToolset(Tab As Object, IsVisible As Boolean) Implements ITool.UpdateVisualisedToolset
+    Public Event UpdateVisualisedToolset(Tab As Object, IsVisible As Boolean) Implements Architectural.Tools.ITool.UpdateVisualisedToolset
 
-    Public Event Deactivate(Elements As List(Of Architectural.Elements.Element)) Implements ITool.Deactivate
+    Public Event Deactivate(Elements As List(Of Architectural.Elements.Element)) Implements Architectural.Tools.ITool.Deactivate
 
 End Class
 End Namespace

@@ -26,7 +26,7 @@ Imports VectorDraw.Professional.Constants
 
 Namespace Tools
 Public Class PV_StringTool
-	Implements ITool
+	Implements Architectural.Tools.ITool
 
 #Region "Constructors"
 
@@ -87,7 +87,7 @@ Public Class PV_StringTool
 		End Set
 	End Property
 
-	Public Sub Activate(Optional Args As Object = Nothing) Implements ITool.Activate
+	Public Sub Activate(Optional Args As Object = Nothing) Implements Architectural.Tools.ITool.Activate
 		_StatusLabel.Text = _Strings.LocalizedString("CreateNewPV_String")
 		' Only a boxed ToolMode selects the starting mode. Any other argument, including Nothing
 		' or a plain Integer, falls back to CreatePVString.
@@ -102,7 +102,7 @@ Public Class PV_StringTool
 		RaiseEvent Deactivate(Nothing)
 	End Sub
 
-	Public Sub Reset() Implements ITool.Reset
+	Public Sub Reset() Implements Architectural.Tools.ITool.Reset
 		_StatusLabel.Text = _Strings.LocalizedString("CreateNewPV_String")
 		Me.SetCursor(CursorType.Default)
 		_ContextMenuIsVisible = False
@@ -127,7 +127,7 @@ Public Class PV_StringTool
 	End Function
 
 	Public Sub InitializePropertyGrid(pg As XPropertyGrid, HomogenousSelection As List(Of Element)) _
-	Implements ITool.InitializePropertyGrid
+	Implements Architectural.Tools.ITool.InitializePropertyGrid
 		' The selection is assumed non-empty and made only of PVStringFloorPlan items. An empty
 		' list throws here.
 		Dim pvString As PVStringFloorPlan = HomogenousSelection(0)
@@ -154,7 +154,7 @@ Public Class PV_StringTool
 		' 'ModelName'
 		If pg.Properties.ContainsKey("ModelName") Then
 			With pg.Properties("ModelName")
-				.ButtonImage = Utils.GetImage("electrical\PV_String.png")
+				.ButtonImage = VelmeMex.Imaging.Utils.GetImage("electrical\PV_String.png")
 				.EditorType = EditorTypes.XButton
 			End With
 		End If
@@ -162,7 +162,7 @@ Public Class PV_StringTool
 		' 'ModelFamily'
 		If pg.Properties.ContainsKey("ModelFamily") Then
 			With pg.Properties("ModelFamily")
-				.ButtonImage = Utils.GetImage("common\PDF.png")
+				.ButtonImage = VelmeMex.Imaging.Utils.GetImage("common\PDF.png")
 				.EditorType = EditorTypes.XButton
 			End With
 		End If
@@ -182,20 +182,20 @@ Public Class PV_StringTool
 
 	End Sub
 
-	Public Sub PrefilterCommand(cmd As Undo.Command) Implements ITool.PrefilterCommand
+	Public Sub PrefilterCommand(cmd As Undo.Command) Implements Architectural.Tools.ITool.PrefilterCommand
 
 	End Sub
 
-	Public Sub ClearActionDrawFigures() Implements ITool.ClearActionDrawFigures
+	Public Sub ClearActionDrawFigures() Implements Architectural.Tools.ITool.ClearActionDrawFigures
 	End Sub
 
-	Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
+	Public ReadOnly Property CommandSet As List(Of String) Implements Architectural.Tools.ITool.CommandSet
 		Get
 			Return New List(Of String)
 		End Get
 	End Property
 
-	Public ReadOnly Property ContextMenu As ContextMenuStrip Implements ITool.ContextMenu
+	Public ReadOnly Property ContextMenu As ContextMenuStrip Implements Architectural.Tools.ITool.ContextMenu
 		Get
 			Return _ContextMenu
 		End Get
@@ -213,7 +213,7 @@ Public Class PV_StringTool
 		End Get
 	End Property
 
-	Public ReadOnly Property Name As String Implements ITool.Name
+	Public ReadOnly Property Name As String Implements Architectural.Tools.ITool.Name
 		Get
 			Return "PV_StringTool"
 		End Get
@@ -240,7 +240,7 @@ Public Class PV_StringTool
 		electricalTab.Groups.Add(pvGroup)
 	End Sub
 
-	Private ReadOnly Property Toolset As Toolset Implements ITool.Toolset
+	Private ReadOnly Property Toolset As Toolset Implements Architectural.Tools.ITool.Toolset
 		Get
 			Return _Toolset
 		End Get
@@ -254,14 +254,14 @@ Public Class PV_StringTool
 		Return (CType(_Toolset.GetTool("PVStringNoOfColumns"), NumericUpDown)).Value
 	End Function
 
-	Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements ITool.UpdateMyToolset
+	Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements Architectural.Tools.ITool.UpdateMyToolset
 		If toolkey.StartsWith("PVToolMode_") Then
 			Mode = GetMode(toolkey.Replace("PVToolMode_", String.Empty))
 			RaiseEvent UpdateVisualisedToolset(_Toolset.GetGroup("GroupPVString"), False)
 		End If
 	End Sub
 
-	Public Sub Action(cmd As String, arg As Object) Implements ITool.Action
+	Public Sub Action(cmd As String, arg As Object) Implements Architectural.Tools.ITool.Action
 	End Sub
 
 	Private Sub DeletePVPanel()
@@ -373,7 +373,7 @@ Public Class PV_StringTool
 		Return (roof, (From f In roof.Faces Where f.ToPolyline.WithZ(0).Includes(pt)).FirstOrDefault)
 	End Function
 
-	Public Sub MouseDown(ByVal e As System.Windows.Forms.MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseDown
+	Public Sub MouseDown(ByVal e As System.Windows.Forms.MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseDown
 		If _ContextMenuIsVisible Then Return
 		If e.Button = MouseButtons.Right Then Return
 
@@ -381,7 +381,7 @@ Public Class PV_StringTool
 	End Sub
 
 
-	Public Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseUp
+	Public Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseUp
 		' The first click after the context menu opens only closes the menu and starts no tool
 		' action.
 		If _ContextMenuIsVisible Then
@@ -416,7 +416,7 @@ Public Class PV_StringTool
 		Return Nothing
 	End Function
 
-	Public Function ActionDraw(ByVal sender As Object, ByVal action As Object, ByVal isHideMode As Boolean, ByRef cancel As Boolean) As ActionDrawResult Implements ITool.ActionDraw
+	Public Function ActionDraw(ByVal sender As Object, ByVal action As Object, ByVal isHideMode As Boolean, ByRef cancel As Boolean) As ActionDrawResult Implements Architectural.Tools.ITool.ActionDraw
 		If ViewAction Then Return ActionDrawResult.Empty
 		Dim _action As VectorDraw.Actions.BaseAction = CType(action, VectorDraw.Professional.Actions.ActionManager)
 		Dim pt As aPoint = GetCurrentPoint()
@@ -448,13 +448,13 @@ Public Class PV_StringTool
 		_ContextMenu = New ContextMenuStrip
 		_CMCancel = New ToolStripMenuItem(_Strings.LocalizedString("Cancel"))
 		_ContextMenu.Items.Add(_CMCancel)
-		_CMArrow = New ToolStripMenuItem(_Strings.LocalizedString("Select"), Utils.GetImage("Cursors\black_arrow_16.png"))
+		_CMArrow = New ToolStripMenuItem(_Strings.LocalizedString("Select"), VelmeMex.Imaging.Utils.GetImage("Cursors\black_arrow_16.png"))
 		_ContextMenu.Items.Add(_CMArrow)
 		AddHandler _CMCancel.Click, AddressOf Cancel_Click
 		AddHandler _CMArrow.Click, AddressOf ArrowClick
 	End Sub
 
-	Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements ITool.ProcessKeyStroke
+	Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements Architectural.Tools.ITool.ProcessKeyStroke
 		' Escape resets and leaves the tool only when no modifier key is held.
 		If Not lAlt And Not lCtrl And Not lShift Then
 			If KeyCode = Keys.Escape Then
@@ -650,7 +650,7 @@ Public Class PV_StringTool
 		Return arr.Concat({pvPanel.PerimeterPolyline.ToVdPolyline(document, Color.Blue, VdConstLineWeight.LW_100)})
 	End Function
 
-	Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
+	Public ReadOnly Property TypeOfElementsCreated As Type Implements Architectural.Tools.ITool.TypeOfElementsCreated
 		Get
 			Return GetType(PVStringFloorPlan)
 		End Get
@@ -659,10 +659,10 @@ Public Class PV_StringTool
 	Private _ContextMenuIsVisible As Boolean
 	Private _Toolset As Toolset
 	Private _Strings As LocalizedStrings
-	Public Event UndoableCommand(cmd As Undo.Command) Implements ITool.UndoableCommand
-	Public Event UpdateVisualisedToolset(obj As Object, activateContextTab As Boolean) Implements ITool.UpdateVisualisedToolset
+	Public Event UndoableCommand(cmd As Undo.Command) Implements Architectural.Tools.ITool.UndoableCommand
+	Public Event UpdateVisualisedToolset(obj As Object, activateContextTab As Boolean) Implements Architectural.Tools.ITool.UpdateVisualisedToolset
 	Private _MouseCursor As CursorType = CursorType.Panning
-	Public Event Deactivate(addToSelection As List(Of Element)) Implements ITool.Deactivate
+	Public Event Deactivate(addToSelection As List(Of Element)) Implements Architectural.Tools.ITool.Deactivate
 	Private _StatusLabel As System.Windows.Forms.Label
 	Private document As vdObjects.vdDocument
 	Private _vd As vdControls.vdFramedControl
@@ -688,7 +688,7 @@ Public Class PV_StringTool
 		Me.document = document
 	End Sub
 
-	Public Sub MouseLeave(ByVal e As System.EventArgs, ByRef cancel As Boolean) Implements ITool.MouseLeave
+	Public Sub MouseLeave(ByVal e As System.EventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseLeave
 	End Sub
 
 End Class

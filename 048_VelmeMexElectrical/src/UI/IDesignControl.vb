@@ -50,11 +50,13 @@ Namespace UI
     End Interface
 
     ''' <summary>
-    ''' A design panel: its areas, the commands it accepts, and the two calls the host makes
-    ''' after a change, UpdateControls (show the data again) and Calculate.
+    ''' A design panel: its areas, the commands it accepts, its help page, and the two calls the
+    ''' host makes after a change, UpdateControls (show the data again) and Calculate.
     ''' </summary>
     Public Interface IDesignControl
         Inherits IDrawingAreaUC, ICommandReceiver
+        ''' <summary>The help page of the panel, relative to its host's help path.</summary>
+        ReadOnly Property HelpTopic As String
         Sub UpdateControls()
         Sub Calculate()
     End Interface

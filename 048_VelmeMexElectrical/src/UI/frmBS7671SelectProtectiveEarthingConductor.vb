@@ -19,11 +19,11 @@ Public Class frmBS7671SelectProtectiveEarthingConductor
 
     Private WithEvents _Controls As XControlList
     Private WithEvents _xGridCables As XGrid
-    Private _Cable As Cable
+    Private _Cable As VelmeMex.Electrical.Elements.Cable
     Private _UndoController As New UndoController("", "")
 
 
-    Public Sub New(ByVal Cable As Cable)
+    Public Sub New(ByVal Cable As VelmeMex.Electrical.Elements.Cable)
 
         ' This call is required by the designer.
         InitializeComponent()

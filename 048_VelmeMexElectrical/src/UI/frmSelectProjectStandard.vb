@@ -91,8 +91,8 @@ Namespace UI
     End Property
 
     Private Sub SetIcons()
-      PicExclamation.Image = Utils.GetImage("Common\exclamation_32.png")
-      PicInfo.Image = Utils.GetImage("Common\information_32.png")
+      PicExclamation.Image = VelmeMex.Imaging.Utils.GetImage("Common\exclamation_32.png")
+      PicInfo.Image = VelmeMex.Imaging.Utils.GetImage("Common\information_32.png")
     End Sub
 
     Private Sub BtnOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click

@@ -22,7 +22,7 @@ Namespace UI
 ''' loads, generator for essential loads, UPS for critical loads.
 ''' </summary>
 Public Class pnlAbsorbedPower
-    Implements IDistributionControl, IDataChanger, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions
+    Implements IDistributionControl, IReceivesGeometryAndMechanical, IDataChanger, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions
     Dim ActiveProject As ElectricalProject
     Dim _pnlDistribution As pnlDistribution
     Private WithEvents _xControls As XControlList
@@ -115,7 +115,7 @@ Public Class pnlAbsorbedPower
         AddSummaries(layout, {"Load.kw"}, Infragistics.Win.UltraWinGrid.SummaryType.Sum, Nothing)
 
     End Sub
-    Public ReadOnly Property HelpTopic As String = "absorbedpower" Implements IHasHelpTopic.HelpTopic
+    Public ReadOnly Property HelpTopic As String = "absorbedpower" Implements IDistributionControl.HelpTopic
     Public ReadOnly Property HasControlsArea As Boolean = True Implements IHasControlsArea.HasControlsArea
     Public ReadOnly Property HasPicturesArea As Boolean = False Implements IHasPicturesArea.HasPicturesArea
     Public ReadOnly Property HasVectorDrawingArea As Boolean = False Implements IHasVectorDrawingArea.HasVectorDrawingArea
@@ -286,12 +286,12 @@ Public Class pnlAbsorbedPower
         Return True
     End Function
 
-    Public Sub EnableDisableTools() Implements ICommandReceiver.EnableDisableTools
+    Public Sub EnableDisableTools()
 
     End Sub
 
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IKeystrokeReceiver.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
 
     End Sub
 
@@ -303,10 +303,10 @@ Public Class pnlAbsorbedPower
     End Property
 
 
-    Public Sub SetIcons() Implements IReceivesGeometryAndMechanical.SetIcons, IDistributionControl.SetIcons
-        tabLoads.Tab.Appearance.Image = Utils.GetImage("Electrical\lightning_16.png")
-        tabPowers.Tab.Appearance.Image = Utils.GetImage("Electrical\cableline_16.png")
-        tabCapacitors.Tab.Appearance.Image = Utils.GetImage("Electrical\cableline_16.png")
+    Public Sub SetIcons() Implements IReceivesGeometryAndMechanical.SetIcons
+        tabLoads.Tab.Appearance.Image = VelmeMex.Imaging.Utils.GetImage("Electrical\lightning_16.png")
+        tabPowers.Tab.Appearance.Image = VelmeMex.Imaging.Utils.GetImage("Electrical\cableline_16.png")
+        tabCapacitors.Tab.Appearance.Image = VelmeMex.Imaging.Utils.GetImage("Electrical\cableline_16.png")
     End Sub
 
 
@@ -329,10 +329,10 @@ Public Class pnlAbsorbedPower
         _xControls.Update("")
         UpdateControls()
     End Sub
-    Public Event UpdateVisualisedToolset(sender As Object, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateVisualisedToolset
-    Public Event DeleteRibbonGroupTools(sender As Object, group As String, priority As Integer) Implements IHasToolSet.DeleteRibbonGroupTools
-    Public Event FocusRibbonTab(sender As Object, tab As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(ToolKey As String, ByRef tool As ToolBase) Implements IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     ''' <summary>
     ''' Grid edits are only forwarded here. Recalculation for load kinds happens in AfterCellUpdate.
     ''' </summary>
@@ -341,7 +341,7 @@ Public Class pnlAbsorbedPower
     End Sub
 
 
-    Public Event GenericEvent(sender As Object, e As EventArgs) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 
 
     Private Sub GridLoddKinds_AfterRowActivate(sender As Object, e As EventArgs) Handles GridLoadKinds.AfterRowActivate

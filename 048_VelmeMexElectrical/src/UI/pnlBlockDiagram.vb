@@ -22,7 +22,7 @@ Namespace UI
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class pnlBlockDiagram
     Inherits System.Windows.Forms.UserControl
-    Implements IDistributionControl, IDataChanger, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions
+    Implements IDistributionControl, IDataChanger, IHasToolSet, VelmeMex.WindowsForms.ILocalizable, IRaisesGenericEvent, IReceivesActions
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer

@@ -128,12 +128,12 @@ Namespace UI
     End Property
 
 
-    Public Function CanCut() As Boolean
+    Public Function CanCut() As Boolean Implements IDistributionControl.CanCut
       ' Cut is allowed exactly when copy is.
       Return CanCopy()
     End Function
 
-    Public Function CanCopy() As Boolean
+    Public Function CanCopy() As Boolean Implements IDistributionControl.CanCopy
       ' With the tree focused, copying applies to the active pinakas. Otherwise it applies to the
       ' grid selection, and the main busbar is never copyable.
       If _pnlDistribution.myTree.Focused Then
@@ -150,7 +150,7 @@ Namespace UI
 
     End Function
 
-    Public Function CanPaste() As Boolean
+    Public Function CanPaste() As Boolean Implements IDistributionControl.CanPaste
       Try
         ' The first clipboard format that matches decides the result, so the order of these cases
         ' matters.
@@ -173,23 +173,23 @@ Namespace UI
       End Try
     End Function
 
-    Public Function CanPrint() As Boolean
+    Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
       ' Printing is only available in the Electra application. CanProducePDF follows the same
       ' rule.
       Return (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.Application.Ids.Electra)
     End Function
 
-    Public Function CanProducePDF() As Boolean
+    Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
       Return (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.Application.Ids.Electra)
     End Function
 
 
-    Public Function CanProduceDWG() As Boolean
+    Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG
       ' DWG output is never offered from this panel.
       Return False
     End Function
 
-    Public Sub Calculate()
+    Public Sub Calculate() Implements IDistributionControl.Calculate
       ' Without an active pinakas nothing is recalculated and DataChanged is not raised.
       If ActivePinakas Is Nothing Then Exit Sub
       With ActivePinakas
@@ -244,7 +244,7 @@ Namespace UI
       End If
     End Sub
 
-    Public Sub Localize(Optional Language As String = "") Implements WindowsForms.ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements WindowsForms.ILocalizable.Localize
       _Controls.Localize(Language)
     End Sub
 

@@ -48,7 +48,7 @@ Namespace UI
                     ' Refused for this application Id before any document is built.
                     If Application.Current.Id = 20 Then Return False
 
-                    Dim doc As Document = New Document("", Template.Reports, "VelmeMex", "", "", Date.Now)
+                    Dim doc As VelmeMex.Documents.Document = New VelmeMex.Documents.Document("", Template.Reports, "VelmeMex", "", "", Date.Now)
                     doc.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
                     doc.IsWatermarked = License.Instance.Restrictions.WatermarkedReports
 
@@ -687,7 +687,7 @@ Namespace UI
                     End If
 
                 Case "cablereport"
-                    Dim doc As Document = New Document("", Template.Reports, "VelmeMex", "", "", Date.Now)
+                    Dim doc As VelmeMex.Documents.Document = New VelmeMex.Documents.Document("", Template.Reports, "VelmeMex", "", "", Date.Now)
                     doc.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
                     doc.IsWatermarked = License.Instance.Restrictions.WatermarkedReports
 

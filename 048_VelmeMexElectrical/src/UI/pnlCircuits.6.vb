@@ -13,7 +13,7 @@ Imports VelmeMex.WindowsForms.XControls
 Namespace UI
     Partial Public Class pnlCircuits
         Inherits UserControl
-        Implements IDistributionControl, IDataChanger, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions
+        Implements IDistributionControl, IDataChanger, IHasToolSet, VelmeMex.WindowsForms.ILocalizable, IRaisesGenericEvent, IReceivesActions
 
 #Region "Circuit Creation buttons"
 
@@ -158,11 +158,11 @@ Namespace UI
         ''' <summary>
         ''' Both arguments are ignored; the whole toolset is raised again with False.
         ''' </summary>
-        Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+        Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
             RaiseEvent UpdateVisualisedToolset(ToolSet, False)
         End Sub
 
-        Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+        Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements WindowsForms.IReceivesActions.ProcessKeyStroke
             If ActivePinakas Is Nothing Then Exit Sub
             ' Delete removes circuits only while the grid has focus and no cell is being edited,
             ' so Delete inside a cell still edits its text.

@@ -384,7 +384,7 @@ Partial Public Class pnlCircuits
         ' unchanged.
         If _ES.ProjectScope = ScopeOfProject.ImprintOnly Then
 
-            For Each Cable As Cable In aCable.GetCables(NewPoles, Libraries.Cable.FourPolesCablesFilter.All, Libraries.Cable.ThreePolesCablesFilter.All)
+            For Each Cable As VelmeMex.Electrical.Elements.Cable In aCable.GetCables(NewPoles, Libraries.Cable.FourPolesCablesFilter.All, Libraries.Cable.ThreePolesCablesFilter.All)
                 If Cable.mm2 >= ActiveCircuit.Cable.mm2 Then
                     ActiveCircuit.Cable.Grouping.libCable = Cable
                     Exit For

@@ -24,33 +24,33 @@ Partial Public Class pnlCircuits
     ''' reach it.
     ''' </summary>
     Private components As System.ComponentModel.IContainer
-    Friend WithEvents LabelSingleLineNo As Label
-    Friend WithEvents TextSingleLineNoByUser As TextBox
-    Friend WithEvents LabelCode As Label
+    Friend WithEvents LabelSingleLineNo As System.Windows.Forms.Label
+    Friend WithEvents TextSingleLineNoByUser As System.Windows.Forms.TextBox
+    Friend WithEvents LabelCode As System.Windows.Forms.Label
     Friend WithEvents GroupExtraProperties As GroupBox
-    Friend WithEvents LabelInstalledPower As Label
-    Friend WithEvents cbkWCategory As ComboBox
-    Friend WithEvents LabelCriticality As Label
-    Friend WithEvents CbKIND_ID As ComboBox
-    Friend WithEvents ButtonMotorProperties As Button
-    Friend WithEvents LabelLoadType As Label
-    Friend WithEvents cbLoadType As ComboBox
-    Friend WithEvents cbLoadPhases As ComboBox
-    Friend WithEvents NumericUpDown2 As NumericUpDown
-    Friend WithEvents labelSymbol_qmin As Label
-    Friend WithEvents TextLoadsCableLength As NumericUpDown
-    Friend WithEvents labelSymbolL As Label
-    Friend WithEvents LabelLoadsCosf As Label
-    Friend WithEvents TextCableDUmax As NumericUpDown
-    Friend WithEvents labelSymbolDUmax As Label
-    Friend WithEvents TextPOWER As NumericUpDown
-    Friend WithEvents labelSymbolP As Label
-    Friend WithEvents NumericUpDown1 As NumericUpDown
-    Friend WithEvents cbSubpanelID As ComboBox
+    Friend WithEvents LabelInstalledPower As System.Windows.Forms.Label
+    Friend WithEvents cbkWCategory As System.Windows.Forms.ComboBox
+    Friend WithEvents LabelCriticality As System.Windows.Forms.Label
+    Friend WithEvents CbKIND_ID As System.Windows.Forms.ComboBox
+    Friend WithEvents ButtonMotorProperties As System.Windows.Forms.Button
+    Friend WithEvents LabelLoadType As System.Windows.Forms.Label
+    Friend WithEvents cbLoadType As System.Windows.Forms.ComboBox
+    Friend WithEvents cbLoadPhases As System.Windows.Forms.ComboBox
+    Friend WithEvents NumericUpDown2 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbol_qmin As System.Windows.Forms.Label
+    Friend WithEvents TextLoadsCableLength As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolL As System.Windows.Forms.Label
+    Friend WithEvents LabelLoadsCosf As System.Windows.Forms.Label
+    Friend WithEvents TextCableDUmax As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolDUmax As System.Windows.Forms.Label
+    Friend WithEvents TextPOWER As System.Windows.Forms.NumericUpDown
+    Friend WithEvents labelSymbolP As System.Windows.Forms.Label
+    Friend WithEvents NumericUpDown1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cbSubpanelID As System.Windows.Forms.ComboBox
     Friend WithEvents GroupCableImage As GroupBox
-    Friend WithEvents ButtonCableDataSheet As Button
+    Friend WithEvents ButtonCableDataSheet As System.Windows.Forms.Button
     Friend WithEvents PictureCable2 As PictureBox
-    Friend WithEvents Label2 As Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
 
     Private _UserFeeders As VelmeMex.Electrical.Libraries.Feeders
 
@@ -67,8 +67,6 @@ Partial Public Class pnlCircuits
     ''' This event sits in the IHasToolSet region but implements Undo.IDataChanger; removing its
     ''' Implements clause breaks that interface, not IHasToolSet.
     ''' </summary>
-    Public Event DataChanged As Undo.IDataChanger.DataChangedEventHandler Implements Undo.IDataChanger.DataChanged
-    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     ''' <summary>
     ''' This event implements IRaisesGenericEvent, not IHasToolSet, despite the region it sits in.
     ''' </summary>

@@ -46,7 +46,7 @@ Partial Public Class pnlDistribution
     ''' <summary>
     ''' Ends any active vdraw action
     ''' </summary>
-    Public Sub EndVDAction() Implements IReceivesActions.EndVDAction
+    Public Sub EndVDAction() Implements IPanelWithVdraw.EndVDAction
         ' Any failure while ending the action is ignored, so this call never throws, even with no
         ' document or running action.
         Try

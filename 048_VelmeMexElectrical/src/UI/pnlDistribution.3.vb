@@ -24,7 +24,7 @@ Imports VectorDraw.Render
 Namespace UI
 Partial Public Class pnlDistribution
     Inherits UserControl
-    Implements IDataChanger, IHasHelp, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions, ISetsHistoryCheckPoints, IPanelWithVdraw
+    Implements IDataChanger, IHasHelp, IHasToolSet, VelmeMex.WindowsForms.ILocalizable, IRaisesGenericEvent, IReceivesActions, ISetsHistoryCheckPoints, IPanelWithVdraw
 
     Public Sub New(oProject As ElectricalProject)
         _Interfaces = New Dictionary(Of String, IDistributionControl)
@@ -187,7 +187,7 @@ Partial Public Class pnlDistribution
         End Get
     End Property
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return VelmeMex.Localization.ResourceFiles.GetResxFiles(Me.Name)
         End Get
@@ -389,13 +389,13 @@ Partial Public Class pnlDistribution
         PanelTree.EndUpdate()
     End Sub
 
-    Public ReadOnly Property PanelTree As TreeView
+    Public ReadOnly Property PanelTree As TreeView Implements ISetsHistoryCheckPoints.PanelTree
         Get
             Return MyTree
         End Get
     End Property
 
-    Public ReadOnly Property PanelTree_SelectedNodeName As String
+    Public ReadOnly Property PanelTree_SelectedNodeName As String Implements ISetsHistoryCheckPoints.PanelTree_SelectedNodeName
         Get
             ' Requires a selected node.
             Return MyTree.SelectedNode.Name

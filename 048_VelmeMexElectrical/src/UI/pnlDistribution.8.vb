@@ -157,7 +157,7 @@ Partial Public Class pnlDistribution
         Try
             ' Panels cannot be pasted while a UPS or generator is active. Clipboard errors yield
             ' False.
-            Return Util.ClipboardContainsData("DistributionNodeData") AndAlso ActiveUPS Is Nothing AndAlso ActiveGenerator Is Nothing
+            Return VelmeMex.WindowsForms.Util.ClipboardContainsData("DistributionNodeData") AndAlso ActiveUPS Is Nothing AndAlso ActiveGenerator Is Nothing
         Catch ex As Exception
             Return False
         End Try
@@ -277,7 +277,7 @@ Partial Public Class pnlDistribution
     End Function
     Public Function ClipboardCanPasteCircuit(Optional ByRef PanelName As String = "") As Boolean
         Try
-            Return Util.ClipboardContainsData("ElectricalCircuitData")
+            Return VelmeMex.WindowsForms.Util.ClipboardContainsData("ElectricalCircuitData")
         Catch ex As Exception
             Return False
         End Try
@@ -376,7 +376,7 @@ Partial Public Class pnlDistribution
         Try
             ' Busbars can be pasted only onto a main busbar or a coupler. Any exception, including
             ' clipboard access failures, yields False.
-            Return (ActiveBusBar.IsMainBusBar OrElse ActiveBusBar.IsCoupler) AndAlso Util.ClipboardContainsData("ElectricalBusBarData")
+            Return (ActiveBusBar.IsMainBusBar OrElse ActiveBusBar.IsCoupler) AndAlso VelmeMex.WindowsForms.Util.ClipboardContainsData("ElectricalBusBarData")
         Catch ex As Exception
             Return False
         End Try

@@ -154,10 +154,10 @@ Public Partial Class pnlElectricalGeneral
 #Region "Form related"
 
     Private Sub SetIcons()
-        cmnuAddTable.Image = Utils.GetImage("Common\Add.png")
-        cmnuRemoveTable.Image = Utils.GetImage("Common\Delete.png")
-        cmnuResetTable.Image = Utils.GetImage("Common\update.png")
-        cmnuSetDefaultTable.Image = Utils.GetImage("Common\check_16.png")
+        cmnuAddTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\Add.png")
+        cmnuRemoveTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\Delete.png")
+        cmnuResetTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\update.png")
+        cmnuSetDefaultTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\check_16.png")
     End Sub
 
     Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
@@ -286,7 +286,7 @@ Public Partial Class pnlElectricalGeneral
     ''' The tool keys are compared in lower case and map to node names given in GetTreeNodes. A name
     ''' with no node makes Nodes(...) return Nothing, which clears the selection.
     ''' </summary>
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyVisualisedToolset
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _toolSet.UpdateToolState(ToolKey, e)
 
         Select Case ToolKey.ToLowerInvariant
@@ -316,7 +316,7 @@ Public Partial Class pnlElectricalGeneral
         RaiseEvent UpdateVisualisedToolset(ToolSet, False)
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IHasToolSet.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
     ''' <summary>
@@ -412,22 +412,22 @@ Public Partial Class pnlElectricalGeneral
         Dim lImageList = New ImageList()
         lImageList.ColorDepth = ColorDepth.Depth32Bit
 
-        lImageList.Images.Add("Cable", Utils.GetImage("Common\cable16.png"))
-        lImageList.Images.Add("ClimateData", Utils.GetImage("Common\Globe1_16x16.png"))
-        lImageList.Images.Add("Document", Utils.GetImage("Common\report_16.png"))
-        lImageList.Images.Add("Drawings", Utils.GetImage("Drawings\settings_16.png"))
-        lImageList.Images.Add("Engineers", Utils.GetImage("Common\engineer16x16.png"))
-        lImageList.Images.Add("EOQ", Utils.GetImage("Common\table_sum.png"))
-        lImageList.Images.Add("Folder", Utils.GetImage("Common\folder_16.png"))
-        lImageList.Images.Add("Loads", Utils.GetImage("Common\plug-fugue.png"))
-        lImageList.Images.Add("Materials", Utils.GetImage("Common\switch.png"))
-        lImageList.Images.Add("ProjectData", Utils.GetImage("Common\settings_16.png"))
-        lImageList.Images.Add("Products", Utils.GetImage("Common\folder_active.png"))
-        lImageList.Images.Add("Solar", Utils.GetImage("Electrical\pv_array16.png"))
-        lImageList.Images.Add("Special", Utils.GetImage("Electrical\Earthings16.png"))
-        lImageList.Images.Add("Surge", Utils.GetImage("Electrical\panel_yellow.png"))
-        lImageList.Images.Add("Table", Utils.GetImage("Common\table.png"))
-        lImageList.Images.Add("VoltageDrop", Utils.GetImage("Common\cable_voltage.png"))
+        lImageList.Images.Add("Cable", VelmeMex.Imaging.Utils.GetImage("Common\cable16.png"))
+        lImageList.Images.Add("ClimateData", VelmeMex.Imaging.Utils.GetImage("Common\Globe1_16x16.png"))
+        lImageList.Images.Add("Document", VelmeMex.Imaging.Utils.GetImage("Common\report_16.png"))
+        lImageList.Images.Add("Drawings", VelmeMex.Imaging.Utils.GetImage("Drawings\settings_16.png"))
+        lImageList.Images.Add("Engineers", VelmeMex.Imaging.Utils.GetImage("Common\engineer16x16.png"))
+        lImageList.Images.Add("EOQ", VelmeMex.Imaging.Utils.GetImage("Common\table_sum.png"))
+        lImageList.Images.Add("Folder", VelmeMex.Imaging.Utils.GetImage("Common\folder_16.png"))
+        lImageList.Images.Add("Loads", VelmeMex.Imaging.Utils.GetImage("Common\plug-fugue.png"))
+        lImageList.Images.Add("Materials", VelmeMex.Imaging.Utils.GetImage("Common\switch.png"))
+        lImageList.Images.Add("ProjectData", VelmeMex.Imaging.Utils.GetImage("Common\settings_16.png"))
+        lImageList.Images.Add("Products", VelmeMex.Imaging.Utils.GetImage("Common\folder_active.png"))
+        lImageList.Images.Add("Solar", VelmeMex.Imaging.Utils.GetImage("Electrical\pv_array16.png"))
+        lImageList.Images.Add("Special", VelmeMex.Imaging.Utils.GetImage("Electrical\Earthings16.png"))
+        lImageList.Images.Add("Surge", VelmeMex.Imaging.Utils.GetImage("Electrical\panel_yellow.png"))
+        lImageList.Images.Add("Table", VelmeMex.Imaging.Utils.GetImage("Common\table.png"))
+        lImageList.Images.Add("VoltageDrop", VelmeMex.Imaging.Utils.GetImage("Common\cable_voltage.png"))
 
         Manager.Instance.ProductCategories.ForEach(Sub(c)
                                                        lImageList.Images.Add(c.ToString, Utils.GetImage(Manager.Instance.ImageName(c)))

@@ -17,10 +17,10 @@ Public Class pnlElectricalLoadKinds
     ''' raises this event with it.
     ''' </summary>
     Public Event DataChanged(cmd As Command, sender As Object) Implements Undo.IDataChanger.DataChanged
-    Public Event FocusRibbonTab(ToolSet As Toolset, Tab As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(ToolKey As String, args As ToolEventArgs, ByRef Cancel As Boolean) Implements WindowsForms.Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ToolSet As Object, ByRef Handled As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
-    Public Event DeleteRibbonGroupTools(RibbonGroup As RibbonGroup) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
+    Public Event GetTool As WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements WindowsForms.Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
     Private _Project As ElectricalProject
     Private WithEvents _xControls As XControlList
@@ -230,7 +230,7 @@ Public Class pnlElectricalLoadKinds
     End Function
 
 
-    Public Sub UpdateControls() Implements IReceivesActions.UpdateControls
+    Public Sub UpdateControls()
         _xControls.Update("")
     End Sub
 

@@ -90,7 +90,7 @@ Partial Public Class pnlIncomer
     ''' Only the top tab decides the topic. The bottom incomer tabs never change it, and any other
     ''' top tab falls back to "incomer".
     ''' </summary>
-    Public ReadOnly Property HelpTopic As String Implements VelmeMex.WindowsForms.IHasHelpTopic.HelpTopic
+    Public ReadOnly Property HelpTopic As String Implements IDistributionControl.HelpTopic
         Get
             If Me.UltraTabControlTop.SelectedTab Is Me.tabDemand.Tab Then
                 Return "incomer/absorbed_power"
@@ -137,15 +137,15 @@ Partial Public Class pnlIncomer
     ''' <summary>
     ''' Cut is allowed exactly when copy is.
     ''' </summary>
-    Public Function CanCut() As Boolean Implements IReceivesActions.CanCut
+    Public Function CanCut() As Boolean Implements IDistributionControl.CanCut
         Return Me.CanCopy()
     End Function
 
-    Public Function CanCopy() As Boolean Implements IReceivesActions.CanCopy
+    Public Function CanCopy() As Boolean Implements IDistributionControl.CanCopy
         Return _pnlDistribution.ActivePinakas IsNot Nothing OrElse _pnlDistribution.ActiveTransformer IsNot Nothing
     End Function
 
-    Public Function CanPaste() As Boolean Implements IReceivesActions.CanPaste
+    Public Function CanPaste() As Boolean Implements IDistributionControl.CanPaste
         ' Any exception from the clipboard check or the parent lookups yields False, so the paste
         ' command is only disabled.
         Try
@@ -157,16 +157,16 @@ Partial Public Class pnlIncomer
         End Try
     End Function
 
-    Public Function CanPrint() As Boolean Implements IReceivesActions.CanPrint
+    Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
         ' Print and PDF are offered only when the running application's Id is 21.
         Return Application.Current.Id = 21
     End Function
 
-    Public Function CanProducePDF() As Boolean Implements IReceivesActions.CanProducePDF
+    Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
         Return Application.Current.Id = 21
     End Function
 
-    Public Function CanProduceDWG() As Boolean Implements IReceivesActions.CanProduceDWG
+    Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG
         Return False
     End Function
 
@@ -239,7 +239,7 @@ Partial Public Class pnlIncomer
         Me._LastSelectedNode = Me._pnlDistribution.ActiveNode
     End Sub
 
-    Public ReadOnly Property IsControlActive As Boolean Implements VelmeMex.WindowsForms.ILocalizable.IsActive
+    Public ReadOnly Property IsControlActive As Boolean Implements IDistributionControl.IsControlActive
         Get
             ' Reports active only while the panel is visible.
             Return Me.Visible

@@ -18,7 +18,7 @@ Partial Public Class pnlIncomer
     Inherits System.Windows.Forms.UserControl
     Implements IDataChanger, IDistributionControl
 
-    Implements IReceivesActions, ILocalizable, IHasToolSet, IRaisesGenericEvent
+    Implements IReceivesActions, VelmeMex.WindowsForms.ILocalizable, IHasToolSet, IRaisesGenericEvent
 
     Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 

@@ -78,16 +78,10 @@ Partial Public Class pnlIncomer
     ''' In Visual Basic, RaiseEvent on an event with no listeners does nothing, so callers need no
     ''' null check before raising.
     ''' </summary>
-    Event FocusRibbonTab As VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
-    Event GetTool As VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetTool
     ''' <summary>
     ''' This declaration ties the control to the undo contract through the DataChanged event.
     ''' Renaming the event or changing its delegate breaks the Implements clause.
     ''' </summary>
-    Event DataChanged As VelmeMex.Undo.IDataChanger.DataChangedEventHandler Implements VelmeMex.Undo.IDataChanger.DataChanged
-    Event UpdateVisualisedToolset As VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Event GenericEvent As VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
-    Event DeleteRibbonGroupTools As VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
 
 #Region " Data "
 

@@ -21,9 +21,9 @@ Imports VelmeMex.Serialization.WindowsForms
 Namespace UI
 Partial Public Class pnlNodeData
     Inherits UserControl
-    Implements IDistributionControl, IDataChanger, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions
+    Implements IDistributionControl, IDataChanger, IHasToolSet, VelmeMex.WindowsForms.ILocalizable, IRaisesGenericEvent, IReceivesActions
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             ' The resx set is looked up by the control's Name, so renaming the control changes
             ' which resource files are found.

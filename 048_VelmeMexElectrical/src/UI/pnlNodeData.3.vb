@@ -24,7 +24,7 @@ Imports VelmeMex.WindowsForms.XControls
 Namespace UI
 Partial Public Class pnlNodeData
     Inherits System.Windows.Forms.UserControl
-    Implements IRaisesGenericEvent, IReceivesActions, ILocalizable, IDataChanger, IHasToolSet, IDistributionControl
+    Implements IRaisesGenericEvent, IReceivesActions, VelmeMex.WindowsForms.ILocalizable, IDataChanger, IHasToolSet, IDistributionControl
 
 #Region "Public Methods"
 
@@ -42,10 +42,10 @@ Partial Public Class pnlNodeData
                 If VelmeMex.Applications.Application.Current.Id = 20 Then Return False
                 'Εξασφάλιση Πίνακα
                 If ActivePinakas Is Nothing Then Return False
-                Dim Report As Document
+                Dim Report As VelmeMex.Documents.Document
 
                 'Δημιουργία View
-                Report = New Document("", Template.Reports("", Nothing), "VelmeMex", "", "", Date.Now, "", True)
+                Report = New VelmeMex.Documents.Document("", Template.Reports("", Nothing), "VelmeMex", "", "", Date.Now, "", True)
                 ' The print restriction and watermark come from the license and are set before any
                 ' section is added.
                 Report.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
@@ -367,17 +367,17 @@ Partial Public Class pnlNodeData
 
     End Function
 
-    Public Function CanCut() As Boolean Implements IReceivesActions.CanCut
+    Public Function CanCut() As Boolean Implements IDistributionControl.CanCut
         ' Cut is enabled under exactly the same conditions as copy.
         Return CanCopy()
     End Function
 
-    Public Function CanCopy() As Boolean Implements IReceivesActions.CanCopy
+    Public Function CanCopy() As Boolean Implements IDistributionControl.CanCopy
         'Μενού Copy ενεργοποιείται μόνο αν έχω επιλέξει κόμβο διανομής η Μετασχηματιστή
         Return Not _pnlDistribution.ActivePinakas Is Nothing AndAlso Not _pnlDistribution.ActivePinakas.IsInteralPinakas OrElse Not _pnlDistribution.ActiveTransformer Is Nothing
     End Function
 
-    Public Function CanPaste() As Boolean Implements IReceivesActions.CanPaste
+    Public Function CanPaste() As Boolean Implements IDistributionControl.CanPaste
         'Μενού paste  ενεργοποιείται ήδη μόνο αν έχω επιλέξει κόμβο διανομής η Μετασχηματιστή. 
         'Επειδή δεν είναι δυνατό να προσθέσω κόμβο αν δεν έχω επιλέξει κόμβο, δεν χρειάζονται έλεγχοι άλλοι
         Try
@@ -390,15 +390,15 @@ Partial Public Class pnlNodeData
         End Try
     End Function
 
-    Public Function CanPrint() As Boolean
+    Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
         Return Application.Current.Id = 21
     End Function
 
-    Public Function CanProducePDF() As Boolean
+    Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
         Return Application.Current.Id = 21
     End Function
 
-    Public Function CanProduceDWG() As Boolean
+    Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG
         Return False
     End Function
 
@@ -413,7 +413,7 @@ Partial Public Class pnlNodeData
 
 #End Region
 
-    Public Sub Calculate()
+    Public Sub Calculate() Implements IDistributionControl.Calculate
         If ActiveNode IsNot Nothing AndAlso ActiveNode.GetType Is GetType(Pinakas) Then
 
 

@@ -28,7 +28,6 @@ Partial Public Class pnlNodeData
     Implements ILocalizable
     Implements IHasToolSet
 
-    Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 
     ''' <summary>
     ''' Updates the drawing and the current (first) picture box with the picture of the current source.

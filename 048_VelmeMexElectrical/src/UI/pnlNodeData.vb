@@ -25,52 +25,52 @@ Partial Public Class pnlNodeData
     Implements IDistributionControl
     Implements Undo.IDataChanger
     Implements IHasToolSet
-    Implements ILocalizable
+    Implements VelmeMex.WindowsForms.ILocalizable
     Implements IRaisesGenericEvent
     Implements IReceivesActions
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents Label35 As Label
-    Friend WithEvents Label37 As Label
-    Friend WithEvents Label38 As Label
-    Friend WithEvents Label55e As Label
-    Friend WithEvents LabelNOC0 As Label
-    Friend WithEvents LabelSymbolNOC5 As Label
-    Friend WithEvents LabelSymbolNOC4 As Label
-    Friend WithEvents LabelSymbolNOC3 As Label
-    Friend WithEvents LabelSymbolNOC2 As Label
-    Friend WithEvents LabelSymbolNOC1 As Label
-    Friend WithEvents Label23 As Label
-    Friend WithEvents Label24 As Label
-    Friend WithEvents Label26 As Label
-    Friend WithEvents Label27 As Label
-    Friend WithEvents Label28 As Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents Label55e As System.Windows.Forms.Label
+    Friend WithEvents LabelNOC0 As System.Windows.Forms.Label
+    Friend WithEvents LabelSymbolNOC5 As System.Windows.Forms.Label
+    Friend WithEvents LabelSymbolNOC4 As System.Windows.Forms.Label
+    Friend WithEvents LabelSymbolNOC3 As System.Windows.Forms.Label
+    Friend WithEvents LabelSymbolNOC2 As System.Windows.Forms.Label
+    Friend WithEvents LabelSymbolNOC1 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
     Friend WithEvents GroupBattery As GroupBox
-    Friend WithEvents btnSelectBatteryModel As Button
-    Friend WithEvents ButtonBatteryDataSheet As Button
-    Friend WithEvents Label39 As Label
-    Friend WithEvents Label76 As Label
-    Friend WithEvents Label78 As Label
-    Friend WithEvents Label49 As Label
-    Friend WithEvents lblNumberOfModules As Label
-    Friend WithEvents Label45 As Label
-    Friend WithEvents lblVoltageRange As Label
-    Friend WithEvents Label41 As Label
-    Friend WithEvents lblRatedVoltage As Label
-    Friend WithEvents Label43 As Label
-    Friend WithEvents lblRatedCapacity As Label
+    Friend WithEvents btnSelectBatteryModel As System.Windows.Forms.Button
+    Friend WithEvents ButtonBatteryDataSheet As System.Windows.Forms.Button
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents Label76 As System.Windows.Forms.Label
+    Friend WithEvents Label78 As System.Windows.Forms.Label
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents lblNumberOfModules As System.Windows.Forms.Label
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents lblVoltageRange As System.Windows.Forms.Label
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents lblRatedVoltage As System.Windows.Forms.Label
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents lblRatedCapacity As System.Windows.Forms.Label
     Friend WithEvents PanelInverterIsNotHybrid As Panel
     Friend WithEvents PictureInverterIsNotHybrid As PictureBox
-    Friend WithEvents Label42 As Label
-    Friend WithEvents LabelIsHybrid As Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents LabelIsHybrid As System.Windows.Forms.Label
     ''' <summary>
     ''' Private, unlike the Friend fields above, so other classes in the assembly cannot reach this
     ''' label or the text box below.
     ''' </summary>
-    Private WithEvents lblDrawing_No As Label
-    Private WithEvents TextBox2 As TextBox
+    Private WithEvents lblDrawing_No As System.Windows.Forms.Label
+    Private WithEvents TextBox2 As System.Windows.Forms.TextBox
 
     ''' <summary>
     ''' Because it is WithEvents, assigning a new instance moves every Handles-clause handler in
@@ -117,7 +117,6 @@ Partial Public Class pnlNodeData
     ''' Satisfies Undo.IDataChanger. Callers that subscribe through that interface receive only what
     ''' is raised here.
     ''' </summary>
-    Public Event DataChanged As Undo.IDataChanger.DataChangedEventHandler Implements Undo.IDataChanger.DataChanged
 
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
 

@@ -64,7 +64,7 @@ Public Class pnlPinakasBOQ
     ''' <summary>
     ''' Key used by the help system for this panel.
     ''' </summary>
-    Public ReadOnly Property HelpTopic As String = "bill_of_quantity" Implements IHasToolSet.HelpTopic
+    Public ReadOnly Property HelpTopic As String = "bill_of_quantity" Implements IDistributionControl.HelpTopic
     Public ReadOnly Property HasControlsArea As Boolean = True Implements IDistributionControl.HasControlsArea
     Public ReadOnly Property HasVectorDrawingArea As Boolean = False Implements IDistributionControl.HasVectorDrawingArea
     Public ReadOnly Property HasPicturesArea As Boolean = False Implements IDistributionControl.HasPicturesArea
@@ -126,7 +126,7 @@ Public Class pnlPinakasBOQ
         End If
     End Sub
 
-    Public ReadOnly Property IsControlActive As Boolean Implements IReceivesActions.IsControlActive
+    Public ReadOnly Property IsControlActive As Boolean Implements IDistributionControl.IsControlActive
         Get
             ' The panel counts as active exactly while it is visible.
             Return Me.Visible
@@ -248,7 +248,7 @@ Public Class pnlPinakasBOQ
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ' The tool key and state arguments are not used; the whole toolset is re-sent.
         RaiseEvent UpdateVisualisedToolset(ToolSet)
     End Sub

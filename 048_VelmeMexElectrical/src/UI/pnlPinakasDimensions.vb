@@ -26,24 +26,24 @@ Partial Public Class pnlPinakasDimensions
   '==========================================================
   ' ToolSet connection
   '==========================================================
-  Public Event FocusRibbonTab(obj As vdTabName) Implements IHasToolSet.FocusRibbonTab
+  Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
   Public Event GetTool(ToolKey As String, ByRef Tool As Tool) Implements IHasToolSet.GetTool
   Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged
   Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
   Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
-  Public Event DeleteRibbonGroupTools(tabKey As String, grp As String) Implements IHasToolSet.DeleteRibbonGroupTools
+  Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
   Private WithEvents _Controls As XControlList
   Private WithEvents _toolSet As Toolset
 
-  Public Function CanCut() As Boolean Implements IHasToolSet.CanCut
+  Public Function CanCut() As Boolean Implements IDistributionControl.CanCut
     Return CanCopy()
   End Function
 
-  Public Function CanCopy() As Boolean Implements IHasToolSet.CanCopy
+  Public Function CanCopy() As Boolean Implements IDistributionControl.CanCopy
     Return _pnlDistribution.ActivePinakas IsNot Nothing OrElse _pnlDistribution.ActiveTransformer IsNot Nothing
   End Function
 
-  Public Function CanPaste() As Boolean Implements IHasToolSet.CanPaste
+  Public Function CanPaste() As Boolean Implements IDistributionControl.CanPaste
     Try
       ' Because of OrElse, an active transformer enables paste whatever the clipboard holds.
       ' Clipboard errors mean False.
@@ -53,15 +53,15 @@ Partial Public Class pnlPinakasDimensions
     End Try
   End Function
 
-  Public Function CanPrint() As Boolean Implements IHasToolSet.CanPrint
+  Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
     Return True
   End Function
 
-  Public Function CanProducePDF() As Boolean Implements IHasToolSet.CanProducePDF
+  Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
     Return True
   End Function
 
-  Public Function CanProduceDWG() As Boolean Implements IHasToolSet.CanProduceDWG
+  Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG
     Return True
   End Function
 
@@ -234,7 +234,7 @@ Partial Public Class pnlPinakasDimensions
     RaiseEvent UpdateVisualisedToolset(ToolSet, False)
   End Sub
 
-  Public ReadOnly Property DrawingFileName As String Implements IDistributionControl.DrawingFileName
+  Public ReadOnly Property DrawingFileName As String
     Get
       ' Example: code "P01" and short name "DB1" give "P01_DB1_dimensional-drawing". Characters
       ' not allowed in file names are then removed.
@@ -280,7 +280,7 @@ Partial Public Class pnlPinakasDimensions
   End Sub
   Private _Sketcher As Sketches.PinakasDimensioner
 
-  Public ReadOnly Property HelpTopic As String = "dimensioning" Implements IHasToolSet.HelpTopic
+  Public ReadOnly Property HelpTopic As String = "dimensioning" Implements IDistributionControl.HelpTopic
   Public Property ControlAreaWidth As Integer Implements IDistributionControl.ControlAreaWidth
   Public Property VectorDrawingAreaWidth As Integer Implements IDistributionControl.VectorDrawingAreaWidth
   Public Property PicturesAreaWidth As Integer Implements IDistributionControl.PicturesAreaWidth

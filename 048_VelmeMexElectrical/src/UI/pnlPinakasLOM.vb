@@ -12,15 +12,15 @@ Imports VelmeMex.Geometry
 Namespace UI
 
 Partial Public Class pnlPinakasLOM
-    Implements Toolsets.IHasToolSet, ILocalizable, IRaisesGenericEvent, IDistributionControl, IReceivesActions, IDataChanger
+    Implements Toolsets.IHasToolSet, VelmeMex.WindowsForms.ILocalizable, IRaisesGenericEvent, IDistributionControl, IReceivesActions, IDataChanger
 
     ' Ισοδύναμο του "Implements IHasToolSet" - απαραίτητο για μονάχα for the syntax
-    Public Shadows Event FocusRibbonTab(ByVal RibbonTabKey As String, ByVal GroupKey As String, ByVal ToolKey As String) Implements Toolsets.IHasToolSet.FocusRibbonTab
+    Public Shadows Event FocusRibbonTab As Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements Toolsets.IHasToolSet.FocusRibbonTab
     Public Shadows Event GetTool(ByVal ToolKey As String, ByRef SourceTool As Toolsets.Tool) Implements Toolsets.IHasToolSet.GetTool
     Public Shadows Event DataChanged(ByVal cmd As Command, ByVal sender As Object) Implements IDataChanger.DataChanged
     Public Shadows Event UpdateVisualisedToolset(ByVal Toolset As Object, ByVal ForceUpdate As Boolean) Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Public Shadows Event GenericEvent(ByVal cmd As String, Optional ByVal arg As Object = Nothing) Implements IRaisesGenericEvent.GenericEvent
-    Public Shadows Event DeleteRibbonGroupTools(ByVal RibbonTab As String, ByVal RibbonGroup As String, ByVal ToolKeysToKeep As String()) Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Shadows Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
+    Public Shadows Event DeleteRibbonGroupTools As Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
 
     ' Private members
     Private _pnlDistribution As pnlDistribution
@@ -46,7 +46,7 @@ Partial Public Class pnlPinakasLOM
         _xGrid.SetInitiateGridMethod(AddressOf InitiateGrid)
     End Sub
 
-    Public ReadOnly Property HelpTopic As String Implements IControl.HelpTopic
+    Public ReadOnly Property HelpTopic As String Implements IDistributionControl.HelpTopic
         Get
             Return _HelpTopic
         End Get
@@ -103,7 +103,7 @@ Partial Public Class pnlPinakasLOM
 
 #End Region
 
-    Public Sub Calculate()
+    Public Sub Calculate() Implements IDistributionControl.Calculate
         If Not ActiveNode Is Nothing AndAlso ActiveNode.GetType Is GetType(Pinakas) Then
         End If
     End Sub
@@ -119,7 +119,7 @@ Partial Public Class pnlPinakasLOM
             _xGrid.Datasource = Nothing
         End If
     End Sub
-    Public ReadOnly Property IsControlActive As Boolean Implements IReceivesActions.IsControlActive
+    Public ReadOnly Property IsControlActive As Boolean Implements IDistributionControl.IsControlActive
         Get
             ' The panel counts as active whenever it is visible.
             Return Me.Visible
@@ -196,7 +196,7 @@ Partial Public Class pnlPinakasLOM
         _Controls.Localize(Language)
     End Sub
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return VelmeMex.Localization.ResourceFiles.GetResxFiles(Me.Name)
         End Get
@@ -421,8 +421,8 @@ Partial Public Class pnlPinakasLOM
                         If MD.SIEMENSProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.Utils.GetImage("common\PDF.png")
 
                 End Select
-            Case TypeOf HH.RelativeMaterial Is Cable
-                e.Row.Cells("Unbound_Image").Value = Imaging.Utils.GetImage("Electrical\" & CType(HH.RelativeMaterial, Cable).Type.Image)
+            Case TypeOf HH.RelativeMaterial Is VelmeMex.Electrical.Elements.Cable
+                e.Row.Cells("Unbound_Image").Value = Imaging.Utils.GetImage("Electrical\" & CType(HH.RelativeMaterial, VelmeMex.Electrical.Elements.Cable).Type.Image)
         End Select
 
         ' A fixed height of 64 gives the manufacturer logos room; rows do not size to their

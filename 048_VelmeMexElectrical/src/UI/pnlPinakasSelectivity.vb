@@ -124,7 +124,7 @@ Public Class pnlPinakasSelectivity
 
 #Region "IDistributionControl Methods"
     Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean _
-        Implements IDistributionControl.Action
+        Implements WindowsForms.IReceivesActions.Action
         ' Commands are matched case-insensitively. A Nothing cmd throws here.
         Select Case cmd.ToLowerInvariant
             Case "selectivity-print", "print", "preview", "distribution-print"
@@ -217,7 +217,7 @@ Public Class pnlPinakasSelectivity
     End Function
 
     Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) _
-        Implements IDistributionControl.ProcessKeyStroke
+        Implements WindowsForms.IReceivesActions.ProcessKeyStroke
 
     End Sub
 
@@ -348,7 +348,7 @@ Public Class pnlPinakasSelectivity
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         RaiseEvent UpdateVisualisedToolset(ToolSet, False)
     End Sub
 
@@ -419,10 +419,10 @@ Public Class pnlPinakasSelectivity
 
 #Region "Interface Implementation"
     Public Event FocusRibbonTab(ToolsetKey As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(ToolkeyOrCmd As String, ByRef Tool As BaseTool) Implements IHasToolSet.GetTool
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     Public Event DataChanged(ByVal cmd As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
     Public Event UpdateVisualisedToolset(ByVal visualised As Object, SelectLastTab As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
-    Public Event DeleteRibbonGroupTools(tool() As BaseTool) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
     Private WithEvents _Controls As WindowsForms.XControlList
     ''' <summary>

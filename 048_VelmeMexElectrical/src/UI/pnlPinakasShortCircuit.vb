@@ -59,40 +59,40 @@ Public Class pnlPinakasShortCircuit
         _ShortCircuiter = New ShortCircuiter(_pnlDistribution.VdDocument)
     End Sub
 
-    Public ReadOnly Property HelpTopic As String Implements IReceivesActions.HelpTopic
+    Public ReadOnly Property HelpTopic As String Implements IDistributionControl.HelpTopic
         Get
             Return _HelpTopic
         End Get
     End Property
 
-    Public ReadOnly Property HasControlsArea As Boolean Implements IReceivesActions.HasControlsArea
+    Public ReadOnly Property HasControlsArea As Boolean Implements IDistributionControl.HasControlsArea
         Get
             Return _HasControlsArea
         End Get
     End Property
     Private _HasControlsArea As Boolean = True
 
-    Public ReadOnly Property HasVectorDrawingArea As Boolean Implements IReceivesActions.HasVectorDrawingArea
+    Public ReadOnly Property HasVectorDrawingArea As Boolean Implements IDistributionControl.HasVectorDrawingArea
         Get
             Return _HasVectorDrawingArea
         End Get
     End Property
     Private _HasVectorDrawingArea As Boolean = True
 
-    Public ReadOnly Property HasPicturesArea As Boolean Implements IReceivesActions.HasPicturesArea
+    Public ReadOnly Property HasPicturesArea As Boolean Implements IDistributionControl.HasPicturesArea
         Get
             Return _HasPicturesArea
         End Get
     End Property
     Private _HasPicturesArea As Boolean = False
 
-    Public Property ControlAreaWidth As Integer Implements IReceivesActions.ControlAreaWidth
+    Public Property ControlAreaWidth As Integer Implements IDistributionControl.ControlAreaWidth
 
-    Public Property VectorDrawingAreaWidth As Integer Implements IReceivesActions.VectorDrawingAreaWidth
+    Public Property VectorDrawingAreaWidth As Integer Implements IDistributionControl.VectorDrawingAreaWidth
 
-    Public Property PicturesAreaWidth As Integer Implements IReceivesActions.PicturesAreaWidth
+    Public Property PicturesAreaWidth As Integer Implements IDistributionControl.PicturesAreaWidth
 
-    Public Function CanCut() As Boolean Implements IReceivesActions.CanCut
+    Public Function CanCut() As Boolean Implements IDistributionControl.CanCut
         Return CanCopy()
     End Function
 
@@ -100,23 +100,23 @@ Public Class pnlPinakasShortCircuit
     ''' Copy, cut and paste report as unavailable, although Action still handles these commands if
     ''' they arrive.
     ''' </summary>
-    Public Function CanCopy() As Boolean Implements IReceivesActions.CanCopy
+    Public Function CanCopy() As Boolean Implements IDistributionControl.CanCopy
         Return False
     End Function
 
-    Public Function CanPaste() As Boolean Implements IReceivesActions.CanPaste
+    Public Function CanPaste() As Boolean Implements IDistributionControl.CanPaste
         Return False
     End Function
 
-    Public Function CanPrint() As Boolean Implements IReceivesActions.CanPrint
+    Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
         Return True
     End Function
 
-    Public Function CanProducePDF() As Boolean Implements IReceivesActions.CanProducePDF
+    Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
         Return True
     End Function
 
-    Public Function CanProduceDWG() As Boolean Implements IReceivesActions.CanProduceDWG
+    Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG
         Return True
     End Function
 
@@ -375,10 +375,10 @@ Public Class pnlPinakasShortCircuit
 
     Public Event FocusRibbonTab(ribbonTabKey As String) Implements IHasToolSet.FocusRibbonTab
     Public Event GetTool(toolKey As String, ByRef tool As Tool) Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(sender As IVisualiseToolsets, lockUpdates As Boolean) _
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler _
         Implements IHasToolSet.UpdateVisualisedToolset
 
-    Public Event DeleteRibbonGroupTools(tabKey As String, groupKey As String) _
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler _
         Implements IHasToolSet.DeleteRibbonGroupTools
 
     Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged

@@ -26,12 +26,12 @@ Public Class pnlPinakasVoltageDrop
     Implements VelmeMex.WindowsForms.IRaisesGenericEvent
     Implements VelmeMex.WindowsForms.IReceivesActions
 
-    Public Event FocusRibbonTab(sender As ToolSet, RibbonTabKey As System.String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(sender As ToolSet, ToolKey As String, ByRef Tool As Tool) Implements IHasToolSet.GetTool
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     Public Event DataChanged(ByVal cmd As Command, ByVal sender As Object) Implements IDataChanger.DataChanged
     Public Event UpdateVisualisedToolset(sender As Object, ReCalculateLayout As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
     Public Event GenericEvent(sender As Object, EventName As String, ByRef EventArguments As Object) Implements IRaisesGenericEvent.GenericEvent
-    Public Event DeleteRibbonGroupTools(sender As ToolSet, RibbonGroupKey As System.String) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
 
     Private _pnlDistribution As pnlDistribution
 
@@ -58,7 +58,7 @@ Public Class pnlPinakasVoltageDrop
 
     End Sub
 
-    Public ReadOnly Property HelpTopic As String Implements IReceivesActions.HelpTopic
+    Public ReadOnly Property HelpTopic As String Implements IDistributionControl.HelpTopic
         Get
             Return _HelpTopic
         End Get
@@ -258,11 +258,11 @@ Public Class pnlPinakasVoltageDrop
 
     End Function
 
-    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys)
+    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements VelmeMex.WindowsForms.IReceivesActions.ProcessKeyStroke
 
     End Sub
 
-    Public Sub Localize(ByVal Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(ByVal Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
 
         _Controls.Localize(Language)
 
@@ -334,7 +334,7 @@ Public Class pnlPinakasVoltageDrop
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateMyToolset
         RaiseEvent UpdateVisualisedToolset(ToolSet, False)
     End Sub
 

@@ -22,7 +22,7 @@ Public Class pnlRiser
   Implements IDataChanger
   Implements IHasToolSet
   Implements IReceivesActions
-  Implements ILocalizable
+  Implements VelmeMex.WindowsForms.ILocalizable
   Implements IRaisesGenericEvent
 
   Private _pnlDistribution As pnlDistribution
@@ -143,11 +143,11 @@ Public Class pnlRiser
 #End Region
 
 #Region " ILocalizable, IHasToolSet, IReceivesActions Implementation "
-  Public Sub Localize(Language As String) Implements ILocalizable.Localize
+  Public Sub Localize(Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
     _Controls.Localize(Language)
   End Sub
 
-  Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+  Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
     Get
 
       Return Localization.ResourceFiles.GetResxFiles(Me.Name)
@@ -201,7 +201,7 @@ Public Class pnlRiser
 
 #End Region
 
-  Public Sub UpdateControls()
+  Public Sub UpdateControls() Implements IDistributionControl.UpdateControls
 
     If _pnlDistribution.VdDocument Is Nothing Then Exit Sub
     ' The controls are bound to the settings before drawing, so the sketch and the fields show the
@@ -396,11 +396,11 @@ Public Class pnlRiser
 
   Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged
 
-  Public Event UpdateVisualisedToolset(Tools As Toolset, CallingControlDoesNotRepresentTheNewTSI As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
+  Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
   Public Event GenericEvent(sender As Object, KeyCode As String, ByRef Arguement As Object) Implements IRaisesGenericEvent.GenericEvent
-  Public Event FocusRibbonTab(TimeStamp As Date, Name As String, ParentControl As Control) Implements IHasToolSet.FocusRibbonTab
+  Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
   Public Event DeleteRibbonGroupTools(Toolname As String) Implements IHasToolSet.DeleteRibbonGroupTools
-  Public Event GetTool(TimeStamp As Date, Toolname As String, ByRef Tool As Tool, ParentControl As Control) Implements IHasToolSet.GetTool
+  Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
 
 End Class
 End Namespace

@@ -24,6 +24,7 @@ Namespace UI
 
         Public Sub New()
             Me.Controls.Add(Grid)
+            AddHandler Grid.PropertyValueChanged, AddressOf Grid_PropertyValueChanged
         End Sub
 
         ''' <summary>
@@ -57,7 +58,7 @@ Namespace UI
             Grid.Refresh()
         End Sub
 
-        Private Sub Grid_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs) Handles Grid.PropertyValueChanged
+        Private Sub Grid_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs)
             If _Target Is Nothing OrElse e.ChangedItem Is Nothing OrElse e.ChangedItem.PropertyDescriptor Is Nothing Then Return
             Dim name As String = e.ChangedItem.PropertyDescriptor.Name
             Dim change As New UndoableChange(_Target, name, e.ChangedItem.Value, e.OldValue, Nothing, name)

@@ -11,7 +11,7 @@ Imports VelmeMex.Electrical.Sketches
 
 Namespace UI
 Partial Public Class pnlSinglelineDiagram
-    Implements IDistributionControl, IDataChanger, IHasHelp, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions, IPanelWithVdraw
+    Implements IDistributionControl, IHasBusBar, IDataChanger, IHasHelp, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions, IPanelWithVdraw
 
 #Region "Events"
     Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
@@ -26,16 +26,16 @@ Partial Public Class pnlSinglelineDiagram
 #End Region
 
 #Region "Properties"
-    Public ReadOnly Property HelpTopic As String = "singleline" Implements IHasHelp.HelpTopic
+    Public ReadOnly Property HelpTopic As String = "singleline" Implements IDistributionControl.HelpTopic, IHasHelp.HelpTopic
 #End Region
 
 #Region "IPanelWithVdraw"
-    Public ReadOnly Property HasControlsArea As Boolean = True Implements IPanelWithVdraw.HasControlsArea
-    Public ReadOnly Property HasVectorDrawingArea As Boolean = False Implements IPanelWithVdraw.HasVectorDrawingArea
-    Public ReadOnly Property HasPicturesArea As Boolean = False Implements IPanelWithVdraw.HasPicturesArea
-    Public Property ControlAreaWidth As Integer Implements IPanelWithVdraw.ControlAreaWidth
-    Public Property VectorDrawingAreaWidth As Integer Implements IPanelWithVdraw.VectorDrawingAreaWidth
-    Public Property PicturesAreaWidth As Integer Implements IPanelWithVdraw.PicturesAreaWidth
+    Public ReadOnly Property HasControlsArea As Boolean = True Implements IDistributionControl.HasControlsArea
+    Public ReadOnly Property HasVectorDrawingArea As Boolean = False Implements IDistributionControl.HasVectorDrawingArea
+    Public ReadOnly Property HasPicturesArea As Boolean = False Implements IDistributionControl.HasPicturesArea
+    Public Property ControlAreaWidth As Integer Implements IDistributionControl.ControlAreaWidth
+    Public Property VectorDrawingAreaWidth As Integer Implements IDistributionControl.VectorDrawingAreaWidth
+    Public Property PicturesAreaWidth As Integer Implements IDistributionControl.PicturesAreaWidth
 #End Region
 
 #Region "IHasToolSet Implementation"
@@ -43,33 +43,33 @@ Partial Public Class pnlSinglelineDiagram
     ''' <summary>
     ''' Cut follows Copy, and both are disabled for this panel.
     ''' </summary>
-    Public Function CanCut() As Boolean Implements IHasToolSet.CanCut
+    Public Function CanCut() As Boolean Implements IDistributionControl.CanCut
         Return CanCopy()
     End Function
 
-    Public Function CanCopy() As Boolean Implements IHasToolSet.CanCopy
+    Public Function CanCopy() As Boolean Implements IDistributionControl.CanCopy
         Return False
     End Function
 
-    Public Function CanPaste() As Boolean Implements IHasToolSet.CanPaste
+    Public Function CanPaste() As Boolean Implements IDistributionControl.CanPaste
         Return False
     End Function
 
-    Public Function CanPrint() As Boolean Implements IHasToolSet.CanPrint
+    Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
         Return True
     End Function
 
-    Public Function CanProducePDF() As Boolean Implements IHasToolSet.CanProducePDF
+    Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
         Return True
     End Function
 
-    Public Function CanProduceDWG() As Boolean Implements IHasToolSet.CanProduceDWG
+    Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG
         Return True
     End Function
 
 #End Region
 
-    Public Sub Calculate()
+    Public Sub Calculate() Implements IDistributionControl.Calculate
 
     End Sub
 
@@ -92,7 +92,7 @@ Partial Public Class pnlSinglelineDiagram
     End Sub
 
 #Region "ILocalizable Implementation"
-    Public ReadOnly Property IsControlActive As Boolean Implements ILocalizable.IsControlActive
+    Public ReadOnly Property IsControlActive As Boolean Implements IDistributionControl.IsControlActive
         Get
             Return Visible
         End Get
@@ -219,7 +219,7 @@ Partial Public Class pnlSinglelineDiagram
         Return True
     End Function
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
 
         _ActiveTool.ProcessKeyStroke(lAlt, lCtrl, lShift, KeyCode)
     End Sub
@@ -369,7 +369,7 @@ Partial Public Class pnlSinglelineDiagram
 
     Private XPropertyGrid As WindowsForms.XPropertyGrid
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ' Keys are lowercased and each case is lowercased with ToLowerInvariant. A literal case
         ' such as "usea3forms" must therefore be written in lowercase or it will never match.
         Select Case ToolKey.ToLowerInvariant
@@ -526,7 +526,7 @@ Partial Public Class pnlSinglelineDiagram
         End Get
     End Property
 
-    Public Sub EndVDAction()
+    Public Sub EndVDAction() Implements IPanelWithVdraw.EndVDAction
         Try
             ' Any exception is swallowed, so this call does not throw when there is no document or
             ' no command running.

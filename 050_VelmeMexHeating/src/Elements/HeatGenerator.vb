@@ -689,7 +689,7 @@ Namespace Elements
         End Function
 
 
-        Public ReadOnly Property ConnectionPortInlet As ConnectionPort Implements IPipeConnectable.ConnectionPortInlet
+        Public ReadOnly Property ConnectionPortInlet As ConnectionPort
             Get
                 ' Every read renames and recolours the final accessory port, and the inlet takes
                 ' the return water colour. Nothing when the inlet accessories have no final port.
@@ -701,7 +701,7 @@ Namespace Elements
             End Get
         End Property
 
-        Public ReadOnly Property ConnectionPortOutlet As ConnectionPort Implements IPipeConnectable.ConnectionPortOutlet
+        Public ReadOnly Property ConnectionPortOutlet As ConnectionPort
             Get
                 ' Every read renames and recolours the final port, and the outlet takes the supply
                 ' water colour.
@@ -719,7 +719,7 @@ Namespace Elements
             End Get
         End Property
 
-        Public Property Point As Point Implements IPipeConnectable.Point
+        Public Property Point As Point
             Get
                 Return _Point
             End Get
@@ -874,15 +874,13 @@ Namespace Elements
 
 #Region "Geometry info"
 
-        Public Overridable ReadOnly Property RiserSupplyPoint As Point _
-            Implements IPipeConnectable.RiserSupplyPoint
+        Public Overridable ReadOnly Property RiserSupplyPoint As Point
             Get
                 Return New Point(0, 0, 0, -1, -1)
             End Get
         End Property
 
-        Public Overridable ReadOnly Property RiserReturnPoint As Point _
-            Implements IPipeConnectable.RiserReturnPoint
+        Public Overridable ReadOnly Property RiserReturnPoint As Point
             Get
                 Return New Point(0, 0, 0, -1, -1)
             End Get

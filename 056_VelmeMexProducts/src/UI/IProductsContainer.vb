@@ -21,6 +21,11 @@ Namespace UI
         ''' </summary>
         ReadOnly Property Units As Units
 
+        ''' <summary>
+        ''' The node of the products tree the user has selected.
+        ''' </summary>
+        ReadOnly Property SelectedNode As System.Windows.Forms.TreeNode
+
         Function GetLibraryNode(ByVal node As System.Windows.Forms.TreeNode) As System.Windows.Forms.TreeNode
         ''' <summary>
         ''' Reports whether the given tree node is locked, alongside CanEdit for the container as a

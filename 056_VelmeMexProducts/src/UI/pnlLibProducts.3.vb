@@ -212,7 +212,7 @@ Namespace UI
                     PrintReport(ReportDestination.Printer)
 
                 Case "preview", cmnuPreview.Name.ToLowerInvariant
-                    PrintReport(ReportDestination.Preview)
+                    PrintReport(ReportDestination.Screen)
 
                 Case "addtofavorites", cmnuAddToFavorites.Name.ToLowerInvariant
                     AddToFavorites()

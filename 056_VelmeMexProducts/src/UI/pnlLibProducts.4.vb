@@ -173,7 +173,7 @@ Namespace UI
 
 			' The suggested name is the library file name with "My_" in front, e.g.
 			' "My_products.lib".
-			Dim suggFileName As String = String.Format("My_{0}", IO.Path.GetFileName(SelectedLibrary.Filename))
+			Dim suggFileName As String = String.Format("My_{0}", System.IO.Path.GetFileName(SelectedLibrary.Filename))
 
 			Dim title As String = SimpleLocalization.L("Export BIM library as '.lib' file", "Εξαγωγή ολόκληρης ΒΙΜ βιβλιοθήκης σαν '.lib' αρχείο")
 			Dim filename As String = Dialogs.SaveFileAs(title, "", suggFileName, "Lib Files (*.lib)|*.lib")
@@ -236,7 +236,7 @@ Namespace UI
 				Return Application.Current.Language
 			End Get
 		End Property
-		ReadOnly Property SelectedNode As System.Windows.Forms.TreeNode
+		ReadOnly Property SelectedNode As System.Windows.Forms.TreeNode Implements IProductsContainer.SelectedNode
 			Get
 				Return MyTree.SelectedNode
 			End Get

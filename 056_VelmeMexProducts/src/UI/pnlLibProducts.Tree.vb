@@ -151,7 +151,6 @@ Namespace UI
             _currentTables.AddRange(GetNodeTables(node))
             If node IsNot Nothing AndAlso TypeOf node.Tag Is ModelTable Then
                 _currentTable = CType(node.Tag, ModelTable)
-                splitModels.Panel2Collapsed = False
             Else
                 _currentTable = Nothing
                 GridTables.DataSource = TablesGridDatasource

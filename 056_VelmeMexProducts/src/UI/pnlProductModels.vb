@@ -209,7 +209,7 @@ Public Class pnlProductModels
 
         ' Or evaluates both sides, so CanEdit is always read. Manufacturer libraries allow editing
         ' even when CanEdit is False.
-        If (Me.ActiveLibrary IsNot Nothing AndAlso Me.ActiveLibrary.Type = LibraryType.Manufacturer) Or Me.pnlProducts.CanEdit Then
+        If (Me.ActiveLibrary IsNot Nothing AndAlso Me.ActiveLibrary.Type = Libraries.LibraryType.Manufacturer) Or Me.pnlProducts.CanEdit Then
 
             Me.cmnuCutModels.Enabled = True
             Me.cmnuCopyModels.Enabled = True
@@ -367,7 +367,7 @@ Public Class pnlProductModels
             If element Is Nothing Then
                 Return
             End If
-            Dim item As ISelectableItem = element.SelectableItem
+            Dim item As Infragistics.Shared.ISelectableItem = element.SelectableItem
             ' This is an exact type check. Right-clicking a cell makes it active, so its row
             ' becomes ActiveModel and is included in SelectedModels.
             If item IsNot Nothing AndAlso item.[GetType]() Is GetType(UltraGridCell) Then

@@ -104,6 +104,12 @@ Namespace UI
             End Get
         End Property
 
+        Public ReadOnly Property SelectedNode As TreeNode Implements IProductsContainer.SelectedNode
+            Get
+                Return _tree.SelectedNode
+            End Get
+        End Property
+
         Private ReadOnly Property Locked As Boolean Implements IProductsContainer.Locked
             Get
                 Return False
@@ -262,7 +268,7 @@ Namespace UI
                 Exit Sub
             End If
             Dim tables = _project.GetProductTables(Manager.Instance.GetModelTableCategory(t))
-            Dim changes As New List(Of UndoableChange) From {UndoableChange.RemoveFromList(t, tables)}
+            Dim changes As New List(Of UndoableChange) From {UndoableChange.RemoveFromList(t, CType(tables, IList))}
             _currentTable = Nothing
             ExecuteChanges(changes, "")
         End Sub
@@ -281,13 +287,13 @@ Namespace UI
                 Exit Sub
             End If
             Dim tables = _project.GetProductTables(category)
-            Dim changes As New List(Of UndoableChange) From {UndoableChange.RemoveFromList(oldTable, tables)}
+            Dim changes As New List(Of UndoableChange) From {UndoableChange.RemoveFromList(oldTable, CType(tables, IList))}
             Dim newTable As ModelTable = Reflection.CopyUtil.GetCopy(libTable)
             newTable.guid = libTable.guid
             For i = 0 To libTable.Models.Count - 1
                 newTable.Models(i).guid = libTable.Models(i).guid
             Next
-            changes.Add(UndoableChange.AddToList(newTable, tables, Nothing, "", -1))
+            changes.Add(UndoableChange.AddToList(newTable, CType(tables, IList), Nothing, "", -1))
             RaiseEvent TableResetFromLibrary(oldTable, newTable, changes)
             _currentTable = newTable
             ExecuteChanges(changes, "")
@@ -328,8 +334,11 @@ Namespace UI
             Toolset.UpdateToolState(ToolKey, e)
         End Sub
 
+        ''' <summary>
+        ''' Shows the current family again, so its property captions come in the new language.
+        ''' </summary>
         Public Sub Localize(Language As String) Implements ILocalizable.Localize
-            _xPropGrid.Localize(Language)
+            If _currentTable IsNot Nothing Then ShowTable(_currentTable)
         End Sub
 
 #End Region

@@ -16,6 +16,8 @@ namespace VelmeMex.TSystem.IO
             IFC2x3ZIP,
             IFC2x3XML,
             DefaultXmlFileType,
+            /// <summary>The project file of the running program, whatever its extension.</summary>
+            ProjectFile,
         }
 
         public string Description { get; set; }

@@ -56,7 +56,7 @@ Namespace Tools.Beams
 
         Public Function GetBeamPreviewFigures(document As vdDocument, previousPoint As BeamPoint) As IEnumerable(Of vdFigure)
             If Me.Polyline Is Nothing Then Return New List(Of vdFigure)
-            Dim figures As List(Of vdFigure) = {Me.Polyline.ToVdPolyline(document, closed:=Polyline.ClosedFlagArgument.Closed)}.Cast(Of vdFigure).ToList
+            Dim figures As List(Of vdFigure) = {Me.Polyline.ToVdPolyline(document, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)}.Cast(Of vdFigure).ToList
             If previousPoint IsNot Nothing Then figures.Add(New Geometry.Line(Me, previousPoint).ToVdLine(document, Color.Blue, VdConstLineWeight.LW_100))
             Return figures
         End Function
@@ -64,7 +64,7 @@ Namespace Tools.Beams
 
         Public Function GetSnapToWallFigures(document As vdDocument) As IEnumerable(Of vdFigure)
             If Me.SnappedWall Is Nothing Then Return New List(Of vdFigure)
-            Return New vdFigure() {Me.SnappedWall.Wall.GrossPolyline.ToVdPolyline(document, lineColor:=green, closed:=Polyline.ClosedFlagArgument.Closed)}
+            Return New vdFigure() {Me.SnappedWall.Wall.GrossPolyline.ToVdPolyline(document, PenColor:=green, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)}
         End Function
 
 
@@ -91,7 +91,7 @@ Namespace Tools.Beams
 
 
         Public Function GetXedPolyline(document As vdDocument, polyline As Polyline) As IEnumerable(Of vdFigure)
-            Dim figures As New List(Of vdFigure) From {polyline.ToVdPolyline(document, lineColor:=Color.Red, closed:=Geometry.Polyline.ClosedFlagArgument.Closed)}
+            Dim figures As New List(Of vdFigure) From {polyline.ToVdPolyline(document, PenColor:=Color.Red, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.Closed)}
             ' The diagonals 0-2 and 1-3 draw an X, so the outline needs at least four vertexes.
             figures.Add(New Geometry.Line(polyline.Vertexes(0), polyline.Vertexes(2)).ToVdLine(document, Color.Red))
             figures.Add(New Geometry.Line(polyline.Vertexes(1), polyline.Vertexes(3)).ToVdLine(document, Color.Red))

@@ -29,7 +29,7 @@ Public Class BeamTool
 #Region "Private Fields"
     Private _language As String
     Private _units As Units
-    Private _StatusLabel As Label
+    Private _StatusLabel As System.Windows.Forms.Label
     Private document As vdDocument
     Private _vd As vdFramedControl
     Private _Building As Building
@@ -42,7 +42,7 @@ Public Class BeamTool
     Private _frmSelectThermalBridge As UI.frmSelectLibThermalBridge
 #End Region
 
-    Public Sub New(vd As vdFramedControl, building As Building, StatusLabel As Label, units As Units, language As String)
+    Public Sub New(vd As vdFramedControl, building As Building, StatusLabel As System.Windows.Forms.Label, units As Units, language As String)
         ' The document is taken once here; SetDocument replaces it when the active document
         ' changes.
         document = vd.BaseControl.ActiveDocument

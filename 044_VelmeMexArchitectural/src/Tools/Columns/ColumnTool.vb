@@ -38,7 +38,7 @@ Public Class ColumnTool
 
     Private _MouseCursor As CursorType = CursorType.Finger
 
-    Private _StatusLabel As Label
+    Private _StatusLabel As System.Windows.Forms.Label
     Private document As VectorDraw.Professional.vdObjects.vdDocument
     Private _vd As vdFramedControl
 
@@ -58,7 +58,7 @@ Public Class ColumnTool
     ''' </summary>
     Private _perimeterPoints As New List(Of Point)
 
-    Public Sub New(vd As vdFramedControl, building As Building, ByVal StatusLabel As Label, units As Units, language As String)
+    Public Sub New(vd As vdFramedControl, building As Building, ByVal StatusLabel As System.Windows.Forms.Label, units As Units, language As String)
         document = vd.BaseControl.ActiveDocument
         _language = language
         _units = units
@@ -779,7 +779,7 @@ Public Class ColumnTool
     ''' <summary>
     ''' These keys are handled in Action rather than in UpdateMyToolset.
     ''' </summary>
-    Public ReadOnly Property CommandSet As List(Of String)
+    Public ReadOnly Property CommandSet As List(Of String) Implements ITool.CommandSet
         Get
             Dim cs As New List(Of String) From {
                 "SelectColumnThermalBridge",

@@ -48,7 +48,7 @@ Namespace Tools.ThermalBridges
         Implements ITool.UndoableCommand
         Public Event UpdateVisualisedToolset(t As Object, DeleteExisting As Boolean) _
         Implements ITool.UpdateVisualisedToolset
-        Public Event Deactivate(selectedElements As List(Of Element)) Implements ITool.Deactivate
+        Public Event Deactivate(selectedElements As List(Of Elements.Element)) Implements ITool.Deactivate
 
         Private _StatusLabel As System.Windows.Forms.Label
 
@@ -605,7 +605,7 @@ Namespace Tools.ThermalBridges
             If p.ResultingBridge IsNot Nothing Then
                 p.ResultingBridge.Name = _Building.GetNewElementName(SimpleLocalization.L("TB-", "Θ-"))
                 Dim cmd = New AddElementCommand(SimpleLocalization.L("Add thermal bridge",
-                                                                     "Προσθήκη θερμογέφυρας"), _Building, New Element() {p.ResultingBridge})
+                                                                     "Προσθήκη θερμογέφυρας"), _Building, New Elements.Element() {p.ResultingBridge})
                 RaiseEvent UndoableCommand(cmd)
                 clickedPoints.Clear()
             Else
@@ -829,7 +829,7 @@ Namespace Tools.ThermalBridges
 
 
         Public Sub InitializePropertyGrid(proGrid As VelmeMex.WindowsForms.XPropertyGrid,
-                                          bridges As List(Of Element)) _
+                                          bridges As List(Of Elements.Element)) _
         Implements ITool.InitializePropertyGrid
 
             Dim toAdd As List(Of String) = New List(Of String)

@@ -221,14 +221,14 @@ Public Class frmBrowseConTypes
 
             ' The render mode and camera are set before ZoomExtents, so the fit is computed for
             ' the final view.
-            vdCommandAction.View3D_Render(Document3D)
+            Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Render(Document3D)
             Document3D.CommandAction.LookAt(New gPoint(1.5, -1.5, 1.5), New gPoint(-0.5, 0, 0.4))
             Document3D.ZoomExtents()
 
 
             ConstructionTypeSketcher.AddConstructionTypeCrossSection(Document2D, _units, _cType, False, 0.1)
-            vdCommandAction.View3D_VTop(Document2D)
-            vdCommandAction.View3D_Wire2d(Document2D)
+            Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_VTop(Document2D)
+            Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Wire2d(Document2D)
             Document2D.ZoomExtents()
             Document2D.ZoomScale(1.1)
         End If

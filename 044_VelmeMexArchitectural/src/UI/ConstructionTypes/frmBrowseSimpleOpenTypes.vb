@@ -130,7 +130,7 @@ Public Class frmBrowseSimpleOpenTypes
     Private Sub LoadList(Optional mitem As Object = Nothing)
         'Load list
         Dim list As New ExtendedList(Of OpeningType)
-        For Each item In _otypes
+        For Each item As OpeningType In _otypes
             ' Window and Glazing types appear together, so either subtype lists both.
             If (item.Type = _type) OrElse (((item.Type = OpeningType.SubType.Glazing) And (_type = OpeningType.SubType.Window))) OrElse ((item.Type = OpeningType.SubType.Window) And (_type = OpeningType.SubType.Glazing)) Then
                 list.Add(item)

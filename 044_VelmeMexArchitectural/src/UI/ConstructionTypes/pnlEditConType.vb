@@ -156,11 +156,11 @@ Public Class pnlEditConType
     End Sub
 
 #Region "Toolset"
-    Private Event DeleteRibbonGroup(ByVal sender As Object) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Private Event DeleteRibbonGroup As WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
     Public Event DataChanged(ByVal changes As Undo.Command, ByVal sender As Object) Implements Undo.IDataChanger.DataChanged
-    Public Event GetTool(ByVal sender As Object, ByVal ToolKey As String, ByRef e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ByVal sender As Object, ByVal optionsButtonClick As Boolean) Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Public Event FocusRibbonTab(ByVal sender As Object, ByVal TabKey As String) Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
+    Public Event GetTool As WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements WindowsForms.Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Public Event FocusRibbonTab As WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
 
     Private WithEvents _Controls As WindowsForms.XControlList
     Private WithEvents _Toolset As Toolsets.Toolset
@@ -183,7 +183,7 @@ Public Class pnlEditConType
             Return _Toolset
         End Get
     End Property
-    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.UpdateToolState
+    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
     End Sub
 
@@ -1118,7 +1118,7 @@ Public Class pnlEditConType
 
         '3D LAYER VISUALISATION add
         ConstructionTypeSketcher.AddConstructionType3D(Document3D, _ActiveConstructionType, False)
-        vdCommandAction.View3D_Render(Document3D)
+        Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Render(Document3D)
         ' A fixed camera is set first, and ZoomExtents then fits the drawn layers into that view.
         Document3D.CommandAction.LookAt(New gPoint(1.5, -1.5, 1.5), New gPoint(-0.5, 0, 0.4))
         Document3D.ZoomExtents()
@@ -1126,8 +1126,8 @@ Public Class pnlEditConType
         'Update The Cross Cuts (Cross Sections)
         ConstructionTypeSketcher.AddConstructionTypeCrossSection(Document2D, Me.Units, _ActiveConstructionType, True, 0.1)
         ' The cross section is shown as a top view in 2D wireframe.
-        vdCommandAction.View3D_VTop(Document2D)
-        vdCommandAction.View3D_Wire2d(Document2D)
+        Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_VTop(Document2D)
+        Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Wire2d(Document2D)
         Document2D.ZoomExtents()
         Document2D.ZoomScale(1.1)
 

@@ -29,13 +29,13 @@ Partial Public Class pnlEditOpeningType
 
 #Region "Events"
    Public Event DataChanged(ByVal cmd As VelmeMex.Undo.Command, ByVal sender As Object) Implements IDataChanger.DataChanged
-   Public Event GetTool(ByRef Toolset As VelmeMex.WindowsForms.Toolsets.Toolset) Implements IHasToolSet.GetTool
-   Public Event UpdateVisualisedToolset(ByVal e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateVisualisedToolset
-   Public Event FocusRibbonTab(ByVal sender As Object, ByVal e As System.EventArgs) Implements IHasToolSet.FocusRibbonTab
-   Private Event DeleteRibbonGroup(ByVal sender As Object) Implements IHasToolSet.DeleteRibbonGroupTools
+   Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
+   Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
+   Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
+   Private Event DeleteRibbonGroup As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
 
-   Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+   Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
       _Toolset.UpdateToolState(ToolKey, e)
    End Sub
 
@@ -697,13 +697,13 @@ Partial Public Class pnlEditOpeningType
       End If
    End Sub
 
-   Private Sub SelectLibThermalBridgeButtonClicked(propertyName As String, currentlySelectedBridge As ThermalBridge)
+   Private Sub SelectLibThermalBridgeButtonClicked(propertyName As String, currentlySelectedBridge As Elements.ThermalBridge)
       ' The shared dialog is reused between clicks, so the current bridge is preselected each
       ' time.
       frmSelectThermalBridgeForm.SetSelectedBridge(currentlySelectedBridge.Code)
       Dim dialogresult = frmSelectThermalBridgeForm.ShowDialog
       If dialogresult <> Windows.Forms.DialogResult.OK Then Exit Sub
-      Dim NewChange As New UndoableChange(_ActiveOpeningType, propertyName, CopyUtil.GetCopy(Of ThermalBridge)(frmSelectThermalBridgeForm.SelectedBridge), currentlySelectedBridge, Nothing, "")
+      Dim NewChange As New UndoableChange(_ActiveOpeningType, propertyName, CopyUtil.GetCopy(Of Elements.ThermalBridge)(frmSelectThermalBridgeForm.SelectedBridge), currentlySelectedBridge, Nothing, "")
       _xpGrid.EndEdit()
       Dim ArchCommand = New UndoCommands.ArchElementCommand(NewChange, "Επιλογή τιμών από TOTEE")
       ' AfterDo and AfterUndoOrRedo both resketch, so the building model also follows undo and
@@ -714,10 +714,10 @@ Partial Public Class pnlEditOpeningType
       RaiseEvent DataChanged(ArchCommand, Me)
       _xpGrid.Update()
    End Sub
-   Private Sub RemoveThermalBridgeButtonClicked(propertyName As String, currentlySelectedBridge As ThermalBridge)
+   Private Sub RemoveThermalBridgeButtonClicked(propertyName As String, currentlySelectedBridge As Elements.ThermalBridge)
       ' Removing a bridge stores a new ThermalBridge with empty strings and a psi of 0 rather than
       ' Nothing, so later code can still read its Code and Psi.
-      Dim NewChange As New UndoableChange(_ActiveOpeningType, propertyName, New ThermalBridge("", "", 0D), currentlySelectedBridge, Nothing, "")
+      Dim NewChange As New UndoableChange(_ActiveOpeningType, propertyName, CType(New Libraries.ThermalBridge("", "", 0D), Elements.ThermalBridge), currentlySelectedBridge, Nothing, "")
       _xpGrid.EndEdit()
       Dim ArchCommand = New UndoCommands.ArchElementCommand(NewChange, "Επιλογή τιμών από TOTEE")
       ArchCommand.AfterDo = Sub() Me.ThermalBridgesChanged()
@@ -779,8 +779,8 @@ Partial Public Class pnlEditOpeningType
       ConstructionTypeSketcher.AddOpeningType2D(Document2D, _ActiveOpeningType, Me.Units, 0, 0, 0)
       ' The 2D preview is a top-view wireframe. It is fitted to its extents and then scaled by
       ' 1.1.
-      vdCommandAction.View3D_VTop(Document2D)
-      vdCommandAction.View3D_Wire2d(Document2D)
+      Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_VTop(Document2D)
+      Global.VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Wire2d(Document2D)
       Document2D.ZoomExtents()
       Document2D.ZoomScale(1.1)
       Document2D.Redraw(True)

@@ -167,7 +167,7 @@ Public Class pnlLibConstructionTypes
 
     End Function
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements Toolsets.IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
         ' Tool state changes keep the favorites panel in step with the ViewFavorites button; that
         ' tool must be a StateButton.
@@ -703,10 +703,10 @@ Public Class pnlLibConstructionTypes
         ' VB's + binds tighter than &, so the count is incremented before the strings are joined.
         ' With 12 types in the library the defaults are "Code_13" and "<category name> 13". The
         ' number comes from the whole library's list, not from the parent category.
-        Dim c As New ConstructionType("Code_" & CHierarchy.ffb.Count + 1, ConstructionType.UMaxRestrictionsCategory.ExternalWall_UT_max, ParentCat.Name & " " & CHierarchy.ffb.Count + 1)
+        Dim c As New ConstructionType("Code_" & CHierarchy.ConstructionTypes.Count + 1, ConstructionType.UMaxRestrictionsCategory.ExternalWall_UT_max, ParentCat.Name & " " & CHierarchy.ConstructionTypes.Count + 1)
         c.Category = ParentCat
 
-        Dim cmd As New Command(UndoableChange.AddToList(c, CHierarchy.ffb, Nothing, "", -1), "Added ConstructionType", AddressOf LoadMyTree, p)
+        Dim cmd As New Command(UndoableChange.AddToList(c, CHierarchy.ConstructionTypes, Nothing, "", -1), "Added ConstructionType", AddressOf LoadMyTree, p)
         cmd.Execute(False)
         RaiseEvent DataChanged(cmd, Me)
         Dim imgStr As String = If(CHierarchy.Type = LibraryType.VelmeMex, "ConstructionTypeSimpleLocked", "ConstructionTypeSimple")
@@ -728,7 +728,7 @@ Public Class pnlLibConstructionTypes
         ' Both removals are in one Command, so one undo restores the type and its favorite
         ' together. _ActiveConstructionType is used rather than the node tag; AfterSelect sets it
         ' from the selected node.
-        cmds.Add(UndoableChange.RemoveFromList(_ActiveConstructionType, CHierarchy.ffb, Nothing, "", -1))
+        cmds.Add(UndoableChange.RemoveFromList(_ActiveConstructionType, CHierarchy.ConstructionTypes, Nothing, "", -1))
         Dim cmd As New Command(cmds, "Deleted ConstructionType", AddressOf LoadMyTree, MyTree.SelectedNode.Parent)
         cmd.Execute(False)
         MyTree.SelectedNode.Remove()
@@ -770,7 +770,7 @@ Public Class pnlLibConstructionTypes
         If TypeOf MyTree.SelectedNode.Tag Is ConstructionType Then
             lstCTypes.Add(_ActiveConstructionType)
             If lcut And Not NodeLocked(MyTree.SelectedNode) Then
-                cmds.Add(UndoableChange.RemoveFromList(_ActiveConstructionType, GetNodeLibrary(MyTree.SelectedNode).ffb, Nothing, "", -1))
+                cmds.Add(UndoableChange.RemoveFromList(_ActiveConstructionType, GetNodeLibrary(MyTree.SelectedNode).ConstructionTypes, Nothing, "", -1))
             End If
 
         Else
@@ -779,7 +779,7 @@ Public Class pnlLibConstructionTypes
                 If row.IsDataRow Then
                     lstCTypes.Add(CType(row.ListObject, ConstructionType))
                     If lcut And Not NodeLocked(MyTree.SelectedNode) Then
-                        cmds.Add(UndoableChange.RemoveFromList(row.ListObject, GetNodeLibrary(MyTree.SelectedNode).ffb, Nothing, "", -1))
+                        cmds.Add(UndoableChange.RemoveFromList(row.ListObject, GetNodeLibrary(MyTree.SelectedNode).ConstructionTypes, Nothing, "", -1))
                     End If
                 End If
             Next
@@ -826,7 +826,7 @@ Public Class pnlLibConstructionTypes
                 ' 1301 before being stored.
                 [Ctype].PrototypeNearestU = Units.UnitConverter.Convert([Ctype].U, u, 1301)
 
-                cmds.Add(UndoableChange.AddToList([Ctype], CHierarchy.ffb, Nothing, "", -1))
+                cmds.Add(UndoableChange.AddToList([Ctype], CHierarchy.ConstructionTypes, Nothing, "", -1))
             Next
             If cmds.Count > 0 Then
                 ' The tree is rebuilt below, which replaces the node objects, so the old selection

@@ -23,7 +23,7 @@ Public Class Aitisi_Mikrwn_Ergasiwn
   ''' These keys must match the names used in GetValue and f exactly. The checkbox defaults mix
   ''' Latin "OXI" and Greek "ΟΧΙ", and NoValues accepts both.
   ''' </summary>
-  Public Function GetInitialFormData() As FormData
+  Public Function GetInitialFormData() As FormData Implements IReportWithFormData.GetInitialFormData
     Dim initialValues As New Dictionary(Of String, String) From {
       {"ΔΙΕΘΥΝΣΗ ΠΕΡΙΦΕΡΕΙΑΣ", ""},
       {"ΠΕΡΙΟΧΗ / ΠΡΑΚΤΟΡΕΙΟ", ""},
@@ -67,7 +67,7 @@ Public Class Aitisi_Mikrwn_Ergasiwn
   ''' styles are added before the tables because the tables look them up by name. Each call rebuilds
   ''' the whole document from the current field values.
   ''' </summary>
-  Public Function GetDocument(restrictions As Restrictions) As Documents.Document
+  Public Function GetDocument(restrictions As Restrictions) As Documents.Document Implements IReportWithFormData.GetDocument
     ClearContent()
     AddRestrictions(restrictions)
     AddSectionStyle()

@@ -112,7 +112,7 @@ Public Class DeddheInitialConnection : Implements IReportWithFormData
         Return document
     End Function
 
-    Public ReadOnly Property ReportKey() As String
+    Public ReadOnly Property ReportKey() As String Implements IReportWithFormData.ReportKey
         Get
             ' Without form data the key is an empty string.
             If FormData Is Nothing Then Return ""
@@ -161,7 +161,7 @@ Public Class DeddheInitialConnection : Implements IReportWithFormData
     End Sub
 
 #Region "Initialization"
-    Public Function GetInitialFormData() As FormData
+    Public Function GetInitialFormData() As FormData Implements IReportWithFormData.GetInitialFormData
         Dim fields = FieldNames.Select(Function(fn) New FormData.Field(fn, "")).ToArray
 
         Dim initializers = GetInitializers()
@@ -245,7 +245,7 @@ Public Class DeddheInitialConnection : Implements IReportWithFormData
     Private Function GetLogoTable() As Table
         ' The logo is read from the executing assembly's embedded resources on every call, and
         ' each page calls this once.
-        Dim logo As System.Drawing.Image = Utils.GetEmbeddedImage(System.Reflection.Assembly.GetExecutingAssembly, "deddhe_logo.png")
+        Dim logo As System.Drawing.Image = VelmeMex.Imaging.Utils.GetEmbeddedImage(System.Reflection.Assembly.GetExecutingAssembly, "deddhe_logo.png")
 
         Dim t As New Table(document.Sections(0).PageNetWidth, {75, 25})
         t.AddCell("", Nothing)
@@ -630,7 +630,7 @@ Public Class DeddheInitialConnection : Implements IReportWithFormData
         If Not keepCRLF Then text = text.Replace(Environment.NewLine, String.Empty)
 
         ' The arrow bullet is an embedded resource in the executing assembly.
-        Dim bullet As System.Drawing.Image = Utils.GetEmbeddedImage(System.Reflection.Assembly.GetExecutingAssembly, "arrow.png")
+        Dim bullet As System.Drawing.Image = VelmeMex.Imaging.Utils.GetEmbeddedImage(System.Reflection.Assembly.GetExecutingAssembly, "arrow.png")
 
         Dim t As New Table(document.Sections(0).PageNetWidth, {3, 97})
         t.AddCell(New VelmeMex.Documents.Image(bullet, 0.3, True))

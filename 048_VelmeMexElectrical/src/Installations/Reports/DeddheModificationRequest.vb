@@ -169,7 +169,7 @@ Namespace Installations.Reports
             plainNoSpaceAfter.SpaceAfter = 0
             document.Styles.AddRange({tableHeaderFontStyle, smallBoldTextStyle, smallTextStyle, mediumTextStyle, plainNoSpaceAfter})
         End Sub
-        Public Function GetInitialFormData() As FormData
+        Public Function GetInitialFormData() As FormData Implements IReportWithFormData.GetInitialFormData
             Dim fields = (From n In FieldNames Select New FormData.Field(n, "")).ToList
             Dim initializers = GetInitializers()
             For Each i In initializers

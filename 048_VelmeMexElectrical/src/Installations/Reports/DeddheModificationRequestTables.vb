@@ -103,7 +103,7 @@ Public Class DeddheModificationRequestTables
         Public Event DataChanged(command As Undo.Command)
 
         Private Sub AfterCellUpdate(sender As Object, e As CellEventArgs)
-            Dim formField As Field = formData.Fields.Single(Function(f) f.Name = Key)
+            Dim formField As VelmeMex.Reports.FormData.Field = formData.Fields.Single(Function(f) f.Name = Key)
             ' This uses the same separators as ToDatatable in the constructor, so the text
             ' round-trips. Each edit stores the whole table, not just the changed cell.
             Dim value As String = VelmeMex.Data.Datatables.Serialize(Grid.DataSource, vbTab, vbCrLf)
@@ -113,12 +113,12 @@ Public Class DeddheModificationRequestTables
         End Sub
 
         Private Sub InitializeFormFields(formData As FormData, key As String)
-            Dim SameKeyAs = Function(f As Field) f.Name = key
-            Dim formField As Field = formData.Fields.SingleOrDefault(SameKeyAs)
+            Dim SameKeyAs = Function(f As VelmeMex.Reports.FormData.Field) f.Name = key
+            Dim formField As VelmeMex.Reports.FormData.Field = formData.Fields.SingleOrDefault(SameKeyAs)
             ' An existing field is kept as it is, even if its row or column count differs.
             If formField Is Nothing Then
                 Dim tableContent As String = InitializeTableContents(key, RowCount, ColumnCount)
-                formField = New Field(key, tableContent)
+                formField = New VelmeMex.Reports.FormData.Field(key, tableContent)
                 formData.Fields.Add(formField)
             End If
         End Sub

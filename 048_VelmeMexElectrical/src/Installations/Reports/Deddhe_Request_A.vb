@@ -41,7 +41,7 @@ Public Class Deddhe_Request_A
     ''' because each is dereferenced here. Dictionary.Add throws on a repeated key, so every key
     ''' below must be unique.
     ''' </summary>
-    Public Function GetInitialFormData() As FormData
+    Public Function GetInitialFormData() As FormData Implements VelmeMex.Electrical.Reports.IReportWithFormData.GetInitialFormData
         Dim data As New Dictionary(Of String, String)
         data.Add("Περιοχή", _Project.YDE.ParoxosPerioxh)
         data.Add("Πρακτορείο", _Project.YDE.ParoxosPraktorio)

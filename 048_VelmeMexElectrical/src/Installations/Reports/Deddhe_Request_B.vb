@@ -53,7 +53,7 @@ Namespace Installations.Reports
         ''' a repeated key, so every key must be unique. Each key must also be spelled exactly as in
         ''' the GetFieldValue calls in GetDocument, including spacing.
         ''' </summary>
-        Public Function GetInitialFormData() As FormData
+        Public Function GetInitialFormData() As FormData Implements IReportWithFormData.GetInitialFormData
 
             Dim FormFields As New Dictionary(Of String, String)
 
@@ -228,7 +228,7 @@ Namespace Installations.Reports
 
 
             Dim DeddheLogoPath As String = VelmeMex.Imaging.Utils.LocateImageFile("pictures\electrical\DEDDHE_logo.jpg")
-            AddrTable.AddCell(New Table.Cell(New Image(DeddheLogoPath, 4, True, Style.HorizontalAlignments.Left), , Style.HorizontalAlignments.Right))
+            AddrTable.AddCell(New Table.Cell(New VelmeMex.Documents.Image(DeddheLogoPath, 4, True, Style.HorizontalAlignments.Left), , Style.HorizontalAlignments.Right))
             AddrTable.ClearBorders()
             Doc.Add(AddrTable)
 

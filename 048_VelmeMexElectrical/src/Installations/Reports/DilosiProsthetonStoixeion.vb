@@ -5,7 +5,7 @@ Namespace Installations.Reports
         Implements Electrical.Reports.IReportWithFormData
 
 #Region "Properties"
-        Public Property FormData As Reports.FormData Implements Electrical.Reports.IReportWithFormData.FormData
+        Public Property FormData As VelmeMex.Reports.FormData Implements Electrical.Reports.IReportWithFormData.FormData
         Public Property Title As String = "Δήλωση πρόσθετων στοιχείων" Implements Electrical.Reports.IReportWithFormData.Title
         Dim _Project As ElectricalProject
         Public ReadOnly Property ReportKey As String Implements Electrical.Reports.IReportWithFormData.ReportKey
@@ -19,7 +19,7 @@ Namespace Installations.Reports
 #End Region
 
 #Region "Constructor"
-        Public Sub New(ByVal Project As ElectricalProject, Optional ByVal FormData As Reports.FormData = Nothing)
+        Public Sub New(ByVal Project As ElectricalProject, Optional ByVal FormData As VelmeMex.Reports.FormData = Nothing)
             _Project = Project
             Me.FormData = FormData
 
@@ -33,7 +33,7 @@ Namespace Installations.Reports
 #End Region
 
 #Region "FormId"
-        Public Function GetInitialFormData() As Reports.FormData
+        Public Function GetInitialFormData() As VelmeMex.Reports.FormData Implements Electrical.Reports.IReportWithFormData.GetInitialFormData
             ' Dictionary.Add throws on a duplicate key. Every key here must match the one read
             ' back in GetDocument character for character, e.g. "Επαγγελματικη δραστηριοτητα"
             ' without accents.
@@ -58,7 +58,7 @@ Namespace Installations.Reports
 
             ' The form name, and so ReportKey, is the class name, so renaming the class changes
             ' the key given to newly created data.
-            Dim Res As New Reports.FormData(Me.GetType.Name, Data)
+            Dim Res As New VelmeMex.Reports.FormData(Me.GetType.Name, Data)
             Return Res
         End Function
 
@@ -183,7 +183,7 @@ Namespace Installations.Reports
             End Get
         End Property
 
-        Public Event DataChanged(ByVal Sender As Object) Implements Electrical.Reports.IReportWithFormData.DataChanged
+        Public Event DataChanged As Electrical.Reports.IReportWithFormData.DataChangedEventHandler Implements Electrical.Reports.IReportWithFormData.DataChanged
 
 #End Region
 

@@ -26,7 +26,7 @@ Namespace Installations.Reports
         End Sub
 
         ' ###########################################################################################
-        Public Sub InitializeHeaderFooter() Implements VelmeMex.Documents.IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             'Page Headers and Footers
             FirstPageHeader = Nothing : FirstPageFooter = Nothing
             EvenPageHeader = Nothing : EvenPageFooter = Nothing
@@ -83,7 +83,7 @@ Namespace Installations.Reports
         End Sub
 
         ' ###########################################################################################
-        Public Sub InitializeHeaderFooter() Implements VelmeMex.Documents.IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             'Page Headers and Footers
             FirstPageHeader = Nothing : FirstPageFooter = Nothing
             EvenPageHeader = Nothing : EvenPageFooter = Nothing

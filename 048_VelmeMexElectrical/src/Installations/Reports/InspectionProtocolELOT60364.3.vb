@@ -13,12 +13,12 @@ Namespace Installations.Reports
 
 #Region "Table creation"
 
-        Private Function GetELOTHD384OpticalInspectionTable() As Table
-            Dim r As New List(Of Table.Cell)
+        Private Function GetELOTHD384OpticalInspectionTable() As VelmeMex.Documents.Table
+            Dim r As New List(Of VelmeMex.Documents.Table.Cell)
 
             ' Nine relative widths form three groups of number, description and compliance box, so
             ' each printed row holds three checks side by side.
-            Dim t As New Table(PageNetWidth, {4, 21, 8, 4, 22, 8, 4, 21, 8})
+            Dim t As New VelmeMex.Documents.Table(PageNetWidth, {4, 21, 8, 4, 22, 8, 4, 21, 8})
 
             ' The title spans the first two columns. With the six cells after it, the header row
             ' fills all nine columns.

@@ -22,7 +22,7 @@ Namespace Installations.Reports
     ''' the table t, which may be replaced when a page fills.
     ''' </summary>
     Private Sub AddExtraPages(MainPinakas As Pinakas)
-      Dim t As Table = StartNewPageAndGetHeaderTable()
+      Dim t As VelmeMex.Documents.Table = StartNewPageAndGetHeaderTable()
       t.AddCell($"{MainPinakas.ShortName}  ,  {MainPinakas.Name}  {MainPinakas.Phases}~/{MainPinakas.Voltage:N0}V", ,
                 System.Drawing.Color.LightGray, Style.HorizontalAlignments.Center, , 15)
       ' Incomer and header rows of the main board only raise nTotalRowsPerPage. They never start a

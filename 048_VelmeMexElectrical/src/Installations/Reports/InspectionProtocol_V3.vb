@@ -41,17 +41,17 @@ Namespace Installations.Reports
 
 #End Region
 
-    Private Function ELOTTestings() As Table
+    Private Function ELOTTestings() As VelmeMex.Documents.Table
       ' Twelve columns form three groups of number, label, good and not good, with widths adding
       ' up to 100. Cells fill left to right, so each data row holds three tests: 2.1, 2.3 and 2.5,
       ' then 2.2, 2.4 and 2.6.
-      Dim t As Table = New Table(Me.PageNetWidth, {4, 21, 4, 4,
+      Dim t As VelmeMex.Documents.Table = New VelmeMex.Documents.Table(Me.PageNetWidth, {4, 21, 4, 4,
                                                    4, 22, 4, 4,
                                                    4, 21, 4, 4})
 
       ' Holds the όχι cells of the first two groups only. The last group's cells are left out so
       ' they keep the border set by ApplyExternalCellBorders.
-      Dim No_RightBorder_Cells As New List(Of Table.Cell)
+      Dim No_RightBorder_Cells As New List(Of VelmeMex.Documents.Table.Cell)
 
       With t
         .Cell_ActiveStyle = Arial7
@@ -157,16 +157,16 @@ Namespace Installations.Reports
       t.ApplyExternalCellBorders(0.04)
 
       ' This runs after ApplyExternalCellBorders, so these widths overwrite what it set.
-      For Each Cell As Table.Cell In No_RightBorder_Cells
+      For Each Cell As VelmeMex.Documents.Table.Cell In No_RightBorder_Cells
         Cell.BorderRight = 0.02
       Next
 
-      For Each Cell As Table.Cell In t.LastRowCells
+      For Each Cell As VelmeMex.Documents.Table.Cell In t.LastRowCells
         Cell.BorderTop = 0.02
         Cell.BorderBottom = 0.02
       Next
 
-      For Each Cell As Table.Cell In t.FirstRowCells
+      For Each Cell As VelmeMex.Documents.Table.Cell In t.FirstRowCells
         Cell.BorderTop = 0.02
       Next
 
@@ -174,12 +174,12 @@ Namespace Installations.Reports
     End Function
 
 
-    Private Function KEHEMeasurements31() As Table
+    Private Function KEHEMeasurements31() As VelmeMex.Documents.Table
       ' The header row holds a two-column title, καλά, όχι, and remarks in the wide fifth column.
       ' The remarks cell has no span, so each row needs exactly five cells.
-      Dim t As Table = New Table(Me.PageNetWidth, {4, 21, 4, 4, 67})
+      Dim t As VelmeMex.Documents.Table = New VelmeMex.Documents.Table(Me.PageNetWidth, {4, 21, 4, 4, 67})
 
-      Dim No_RightBorder_Cells As New List(Of Table.Cell)
+      Dim No_RightBorder_Cells As New List(Of VelmeMex.Documents.Table.Cell)
 
       With t
         .Cell_ActiveStyle = Arial7
@@ -215,17 +215,17 @@ Namespace Installations.Reports
 
       t.ApplyExternalCellBorders(0.04)
 
-      For Each Cell As Table.Cell In No_RightBorder_Cells
+      For Each Cell As VelmeMex.Documents.Table.Cell In No_RightBorder_Cells
         Cell.BorderRight = 0.02
       Next
 
       ' Only the bottom border is set here, because this last row is the 3.1 row rather than a
       ' remarks row.
-      For Each Cell As Table.Cell In t.LastRowCells
+      For Each Cell As VelmeMex.Documents.Table.Cell In t.LastRowCells
         Cell.BorderBottom = 0.02
       Next
 
-      For Each Cell As Table.Cell In t.FirstRowCells
+      For Each Cell As VelmeMex.Documents.Table.Cell In t.FirstRowCells
         Cell.BorderTop = 0.02
       Next
 

@@ -24,11 +24,11 @@ Public Class pnlApplicationForms
     Implements IRaisesGenericEvent
 
     Public Event FocusRibbonTab(tab As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(sender As IHasToolSet, key As String) Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(sender As IHasToolSet, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event DataChanged(cmd As Command, sender As Object) Implements Undo.IDataChanger.DataChanged
-    Public Event GenericEvent(sender As Object, ByVal e As GenericEventArgs) Implements IRaisesGenericEvent.GenericEvent
-    Public Event DeleteRibbonGroupTools(rg As RibbonGroup) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
     Private _HelpTopic As String
     Private _Viewer As pnlViewPDF
@@ -177,15 +177,15 @@ Public Class pnlApplicationForms
     Private Sub UpdateReport()
         If MyTree.SelectedNode Is Nothing Then Return
         If MyTree.SelectedNode.Tag IsNot Nothing Then
-            Dim d As Documents.Document = DirectCast(MyTree.SelectedNode.Tag, IReportWithFormData).GetDocument(License.Instance.Restrictions)
+            Dim d As Documents.Document = DirectCast(MyTree.SelectedNode.Tag, IReportWithFormData).GetDocument(VelmeMex.Licensing.License.Instance.Restrictions)
             ' License restrictions decide whether the produced document can be printed and whether
             ' it carries a watermark.
-            d.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
-            d.IsWatermarked = License.Instance.Restrictions.WatermarkedReports
+            d.IsPrintRestricted = Not VelmeMex.Licensing.License.Instance.Restrictions.CanPrint
+            d.IsWatermarked = VelmeMex.Licensing.License.Instance.Restrictions.WatermarkedReports
             ' The viewer lets go of the file it is showing before a new PDF is produced and
             ' loaded.
             _Viewer.ReleaseFile()
-            Dim PDFConverter As New PDFConverter(License.Instance.Restrictions.WatermarkText1, Documents.PDFConverter.Modes.Normal, Documents.PdfAType.None)
+            Dim PDFConverter As New PDFConverter(VelmeMex.Licensing.License.Instance.Restrictions.WatermarkText1, Documents.PDFConverter.Modes.Normal, Documents.PdfAType.None)
             ' Each rewrite goes to a new temporary path. _LastFileProduced is the file that PDF
             ' export copies.
             _LastFileProduced = Application.Current.Folders.GetTempFilepath(".pdf", "", True)
@@ -206,10 +206,10 @@ Public Class pnlApplicationForms
             sfd.InitialDirectory = Application.Current.Folders.MyDocumentsFolder
             sfd.FileName = _Project.Name & " - " & _CurrentReportCaption
             If sfd.ShowDialog = DialogResult.OK Then
-                Dim d As Document = DirectCast(MyTree.SelectedNode.Tag, IReportWithFormData).GetDocument(License.Instance.Restrictions)
-                d.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
-                d.IsWatermarked = License.Instance.Restrictions.WatermarkedReports
-                Dim RTFConverter = New RTFConverter(Not License.Instance.Restrictions.CanPrint)
+                Dim d As Document = DirectCast(MyTree.SelectedNode.Tag, IReportWithFormData).GetDocument(VelmeMex.Licensing.License.Instance.Restrictions)
+                d.IsPrintRestricted = Not VelmeMex.Licensing.License.Instance.Restrictions.CanPrint
+                d.IsWatermarked = VelmeMex.Licensing.License.Instance.Restrictions.WatermarkedReports
+                Dim RTFConverter = New RTFConverter(Not VelmeMex.Licensing.License.Instance.Restrictions.CanPrint)
                 RTFConverter.WriteRTF(d, sfd.FileName)
                 If MsgBox("Το έντυπο αποθηκεύθηκε στο αρχείο " & sfd.FileName & vbNewLine & vbNewLine & "Να το ανοίξω;", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     Try

@@ -11,10 +11,10 @@ Namespace Installations.UI
 Public Class pnlHandoverReport
     Implements IHasToolSet, IHasHelp, Undo.IDataChanger, IReceivesActions
 
-    Event GetTool(ByVal sender As Object, e As Toolsets.GetToolEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.GetTool 'Δημιουργία του toolbar
-    Event UpdateVisualisedToolset(ByVal sender As Object, e As Toolsets.ToolStateChangedEventArgs) Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Event DeleteRibbonGroupTools(ByVal sender As Object, e As DeleteRibbonGroupToolsEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
-    Event FocusRibbonTab(ByVal sender As Object, e As FocusRibbonTabEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
+    Event GetTool As WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements WindowsForms.Toolsets.IHasToolSet.GetTool 'Δημιουργία του toolbar
+    Event UpdateVisualisedToolset As Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Event DeleteRibbonGroupTools As WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Event FocusRibbonTab As WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
     Event DataChanged(ByVal cmd As Undo.Command, ByVal sender As Object) Implements Undo.IDataChanger.DataChanged
 
     Private _Toolset As Toolset
@@ -75,7 +75,7 @@ Public Class pnlHandoverReport
 
 #Region "Form events"
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolsetState
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
     End Sub
 
 #End Region

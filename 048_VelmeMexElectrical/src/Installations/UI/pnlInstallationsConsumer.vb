@@ -25,7 +25,7 @@ Partial Public Class pnlInstallationsConsumer
     Implements ILocalizable
     Implements IHasHelp
     Implements IRaisesGenericEvent
-    Public Event GenericEvent(ByVal sender As Object, ByVal p1 As String, ByVal p2 As Object, ByVal p3 As Object, ByVal p4 As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
     Public Event DataChanged(ByVal cmd As Command, ByVal sender As Object) Implements IDataChanger.DataChanged
     Private _HelpTopic As String = "project/parameters/inst/consumer"
     Public ReadOnly Property HelpTopic As String Implements IHasHelp.HelpTopic
@@ -43,7 +43,7 @@ Private ReadOnly Property _Strings(ByVal p1 As String, ByVal ParamArray param() 
         Return If(_Controls IsNot Nothing, _Controls.GetMergedString(p1, param), String.Format("{0} not found!!", p1))
     End Get
 End Property
-Public ReadOnly Property ResxFiles As List(Of String)
+Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
     Get
         Return ResourceFiles.GetResxFiles(String.Format("ElectricalInstallations\{0}", Me.Name))
     End Get

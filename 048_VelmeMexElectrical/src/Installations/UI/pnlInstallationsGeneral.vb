@@ -29,13 +29,13 @@ Public Class pnlInstallationsGeneral
     Implements IHasHelp
 
     Public Event FocusRibbonTab(ToolsetTabKey As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(Toolset As Toolsets.Toolset, ToolKey As String) Implements IHasToolSet.GetTool
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     Public Event DataChanged(Command As Undo.Command, sender As Object) Implements IDataChanger.DataChanged
     Public Event UpdateVisualisedToolset(Element As Object, DeleteExisting As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
     Public Event GenericEvent(sender As Object, name As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
     Public Event DeleteRibbonGroupTools(RibbonGroupName As String) Implements IHasToolSet.DeleteRibbonGroupTools
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IHasToolSet.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
     Private WithEvents _toolSet As Toolset
@@ -126,10 +126,10 @@ Public Class pnlInstallationsGeneral
         SetTreeViewTheme(ProjectTree)
     End Sub
     Private Sub SetIcons()
-        cmnuAddTable.Image = Utils.GetImage("Common\Add.png")
-        cmnuRemoveTable.Image = Utils.GetImage("Common\Delete.png")
-        cmnuResetTable.Image = Utils.GetImage("Common\update.png")
-        cmnuSetDefaultTable.Image = Utils.GetImage("Common\check_16.png")
+        cmnuAddTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\Add.png")
+        cmnuRemoveTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\Delete.png")
+        cmnuResetTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\update.png")
+        cmnuSetDefaultTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\check_16.png")
     End Sub
     ''' <summary>
     ''' A new list is built on every read. Its entries are Nothing until InitializeSubPanels has
@@ -316,7 +316,7 @@ Public Class pnlInstallationsGeneral
     ''' <summary>
     ''' The whole toolset is pushed again after a single tool state changes.
     ''' </summary>
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _toolSet.UpdateToolState(ToolKey, e)
         RaiseEvent UpdateVisualisedToolset(ToolSet, False)
     End Sub
@@ -453,11 +453,11 @@ Public Class pnlInstallationsGeneral
     End Sub
 
     Private Function CanPasteMaterials() As Boolean
-        Return Util.ClipboardContainsData("YDKE_Materials")
+        Return VelmeMex.WindowsForms.Util.ClipboardContainsData("YDKE_Materials")
     End Function
 
     Private Function CanPastePersonnel() As Boolean
-        Return Util.ClipboardContainsData("YDKE_Personnel")
+        Return VelmeMex.WindowsForms.Util.ClipboardContainsData("YDKE_Personnel")
 
     End Function
 
@@ -466,21 +466,21 @@ Public Class pnlInstallationsGeneral
         lImageList.ColorDepth = ColorDepth.Depth32Bit
 
         With lImageList
-            .Images.Add("Cable", Utils.GetImage("Common\cable16.png"))
-            .Images.Add("ClimateData", Utils.GetImage("Common\Globe1_16x16.png"))
-            .Images.Add("Consumer", Utils.GetImage("Common\user16.png"))
-            .Images.Add("Document", Utils.GetImage("Common\report_16.png"))
-            .Images.Add("DrawingSettings", Utils.GetImage("Common\drawing_document_16.png"))
-            .Images.Add("Electrician", Utils.GetImage("Common\helmet.png"))
-            .Images.Add("EOQ", Utils.GetImage("Common\table_sum.png"))
-            .Images.Add("Loads", Utils.GetImage("Common\plug-fugue.png"))
-            .Images.Add("Materials", Utils.GetImage("Common\switch.png"))
-            .Images.Add("Products", Utils.GetImage("Common\folder_active.png"))
-            .Images.Add("Solar", Utils.GetImage("Common\summer16x16.png"))
-            .Images.Add("Special", Utils.GetImage("Common\settings_16.png"))
-            .Images.Add("Surge", Utils.GetImage("Electrical\panel_yellow.png"))
-            .Images.Add("Table", Utils.GetImage("Common\table.png"))
-            .Images.Add("VoltageDrop", Utils.GetImage("Common\cable_voltage.png"))
+            .Images.Add("Cable", VelmeMex.Imaging.Utils.GetImage("Common\cable16.png"))
+            .Images.Add("ClimateData", VelmeMex.Imaging.Utils.GetImage("Common\Globe1_16x16.png"))
+            .Images.Add("Consumer", VelmeMex.Imaging.Utils.GetImage("Common\user16.png"))
+            .Images.Add("Document", VelmeMex.Imaging.Utils.GetImage("Common\report_16.png"))
+            .Images.Add("DrawingSettings", VelmeMex.Imaging.Utils.GetImage("Common\drawing_document_16.png"))
+            .Images.Add("Electrician", VelmeMex.Imaging.Utils.GetImage("Common\helmet.png"))
+            .Images.Add("EOQ", VelmeMex.Imaging.Utils.GetImage("Common\table_sum.png"))
+            .Images.Add("Loads", VelmeMex.Imaging.Utils.GetImage("Common\plug-fugue.png"))
+            .Images.Add("Materials", VelmeMex.Imaging.Utils.GetImage("Common\switch.png"))
+            .Images.Add("Products", VelmeMex.Imaging.Utils.GetImage("Common\folder_active.png"))
+            .Images.Add("Solar", VelmeMex.Imaging.Utils.GetImage("Common\summer16x16.png"))
+            .Images.Add("Special", VelmeMex.Imaging.Utils.GetImage("Common\settings_16.png"))
+            .Images.Add("Surge", VelmeMex.Imaging.Utils.GetImage("Electrical\panel_yellow.png"))
+            .Images.Add("Table", VelmeMex.Imaging.Utils.GetImage("Common\table.png"))
+            .Images.Add("VoltageDrop", VelmeMex.Imaging.Utils.GetImage("Common\cable_voltage.png"))
 
 
             Manager.Instance.ProductCategories.ForEach(Sub(c)

@@ -28,7 +28,7 @@ Public Class pnlInstallationsProtocol
 
 #Region "Events"
 
-    Public Event GenericEvent(ByVal sender As Object, ByVal Type As String, ByVal Argument As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
     Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 
 #End Region

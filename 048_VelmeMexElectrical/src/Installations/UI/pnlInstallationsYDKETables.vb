@@ -10,9 +10,9 @@ Namespace Installations.UI
 ''' through DataChanged as an undo Command, not applied here.
 ''' </summary>
 Public Class pnlInstallationsYDKETables
-    Implements IDataChanger, ILocalizable, IHasHelp, IRaisesGenericEvent, IReceivesActions
+    Implements IDataChanger, VelmeMex.WindowsForms.ILocalizable, IHasHelp, IRaisesGenericEvent, IReceivesActions
 
-    Public Event GenericEvent(ByVal sender As Object, ByVal eventName As String, ByVal arg As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
     ''' <summary>
     ''' This event carries the undoable command for each change; the receiver of DataChanged handles
     ''' the command.
@@ -28,13 +28,13 @@ Public Class pnlInstallationsYDKETables
     Private WithEvents _xGridYDKEPersonnel As XGrid
     Private WithEvents _xGridYDKEMaterials As XGrid
 
-    Public ReadOnly Property ResxFiles As System.Collections.Generic.List(Of String)
+    Public ReadOnly Property ResxFiles As System.Collections.Generic.List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return Localization.ResourceFiles.GetResxFiles($"ElectricalInstallations\{Name}")
         End Get
     End Property
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As System.Windows.Forms.Keys)
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As System.Windows.Forms.Keys) Implements IReceivesActions.ProcessKeyStroke
 
     End Sub
 
@@ -89,7 +89,7 @@ Public Class pnlInstallationsYDKETables
 
     End Sub
 
-    Public Sub Localize(ByVal Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(ByVal Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
         _xGridYDKEMaterials.Localize(Applications.Application.Current.Language, True)
         _xGridYDKEPersonnel.Localize(Applications.Application.Current.Language, True)
 
@@ -355,7 +355,7 @@ Public Class pnlInstallationsYDKETables
 
     End Sub
 
-    Sub UpdateControls() Implements IDataChanger.UpdateControls
+    Sub UpdateControls()
         ' This rebinds both grids to the project's current lists. It is called after every add,
         ' delete and import, and when visibility changes.
         _xGridYDKEPersonnel.Datasource = _project.YDKE.Personnel

@@ -11,7 +11,7 @@ Public Class pnlInstallationsYDKE_Old
     Implements WindowsForms.IHasHelp
     Implements WindowsForms.IRaisesGenericEvent
 
-    Public Event GenericEvent(ByVal sender As Control, ByVal p1 As String) Implements WindowsForms.IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements WindowsForms.IRaisesGenericEvent.GenericEvent
     Public Event DataChanged(cmd As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
     Public ReadOnly Property HelpTopic As String = "project/parameters/inst/ydke" Implements IHasHelp.HelpTopic
 

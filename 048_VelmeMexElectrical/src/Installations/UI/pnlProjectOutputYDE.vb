@@ -42,10 +42,10 @@ Partial Public Class pnlProjectOutputYDE
     Private _ChangeByCode As Boolean = False
     Public Event DataChanged(ByVal DataChangeCommand As Command, ByVal sender As Object) Implements IDataChanger.DataChanged
 
-    Public Event DeleteRibbonGroupTools(ByVal tabTitle As String, ByVal groupTitle As String) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
     Public Event FocusRibbonTab(ByVal tabTitle As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(ByVal tabTitle As String, ByVal groupTitle As String, ByVal toolID As String) Implements IHasToolSet.GetTool
-    Public Event SetHistoryCheckPoint(ByVal commandName As String, ByVal cmdHasFinishedExecution As Boolean, ByVal sender As Object) Implements ISetsHistoryCheckPoints.SetHistoryCheckPoint
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
+    Public Event SetHistoryCheckPoint As ISetsHistoryCheckPoints.SetHistoryCheckPointEventHandler Implements ISetsHistoryCheckPoints.SetHistoryCheckPoint
     Public Event UpdateVisualisedToolset(ByVal myToolSet As Object, ByVal actionHasFinished As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
     Public Event GenericEvent(ByVal sender As Object, ByVal msg As String, ByRef arg As Object) Implements IRaisesGenericEvent.GenericEvent
 
@@ -100,7 +100,7 @@ Partial Public Class pnlProjectOutputYDE
         lCheckByCode = False
     End Sub
 
-    Public Sub Localize(ByVal Language As String)
+    Public Sub Localize(ByVal Language As String) Implements ILocalizable.Localize
     End Sub
 
     Private ReadOnly Property Strings(ByVal p1 As String, ParamArray param As String()) As String
@@ -335,7 +335,7 @@ Partial Public Class pnlProjectOutputYDE
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateToolState
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ' _toolSet exists only after ToolSet has been read once.
         _toolSet.UpdateToolState(ToolKey, e)
     End Sub
@@ -689,13 +689,13 @@ Partial Public Class pnlProjectOutputYDE
     ''' Returns ReportsTree, not PanelsTree, so CheckSelectedNodes, CheckedFloors,
     ''' LoadFloorPrintPreview and the floor-plan button all work on the reports tree.
     ''' </summary>
-    Public ReadOnly Property PanelTree As System.Windows.Forms.TreeView
+    Public ReadOnly Property PanelTree As System.Windows.Forms.TreeView Implements ISetsHistoryCheckPoints.PanelTree
         Get
             Return ReportsTree
         End Get
     End Property
 
-    Public ReadOnly Property PanelTree_SelectedNodeName As String
+    Public ReadOnly Property PanelTree_SelectedNodeName As String Implements ISetsHistoryCheckPoints.PanelTree_SelectedNodeName
         Get
             ' Throws when no node is selected.
             Return ReportsTree.SelectedNode.Name
@@ -1016,7 +1016,7 @@ Partial Public Class pnlProjectOutputYDE
         Next
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
 

@@ -319,7 +319,7 @@ Partial Public Class pnlLibCircuits
         ' empty.
         Return " AND '1'='2' "
     End Function
-    Public Sub EndVDAction() 'canceles action
+    Public Sub EndVDAction() Implements IPanelWithVdraw.EndVDAction 'canceles action
         Try
             VD.ActiveDocument.CommandAction.Cancel()
             ' Setting capture on and then off leaves the control with mouse capture released.

@@ -27,9 +27,8 @@ Imports VectorDraw.Professional.vdObjects
 Namespace Libraries.UI
 Partial Public Class pnlLibCircuits
 	Inherits UserControl
-	Implements IDataChanger, IHasHelp, IHasToolSet, ILocalizable, IRaisesGenericEvent, IReceivesActions, IPanelWithVdraw
+	Implements IDataChanger, IHasHelp, IHasToolSet, VelmeMex.WindowsForms.ILocalizable, IRaisesGenericEvent, IReceivesActions, IPanelWithVdraw
 
-	Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 
 
 #Region " Get Material And deeper "

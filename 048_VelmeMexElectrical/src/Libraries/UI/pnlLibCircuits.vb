@@ -43,7 +43,6 @@ Partial Public Class pnlLibCircuits
     ''' This event is declared with Implements so that listeners holding the panel as an
     ''' IDataChanger receive it. Raising it here is the only way those listeners see the change.
     ''' </summary>
-    Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 #End Region
 
 #Region " Explicit inplementation for IHasToolSet "
@@ -51,14 +50,9 @@ Partial Public Class pnlLibCircuits
     ''' All four toolset events must be declared to satisfy IHasToolSet, even if this panel never
     ''' raises some of them.
     ''' </summary>
-    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
-    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 #End Region
 
 #Region " Explicit inplementation for IRaisesGenericEvent "
-    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 #End Region
 
     Private _HelpTopic As String

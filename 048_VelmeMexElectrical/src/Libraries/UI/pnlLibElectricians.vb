@@ -248,7 +248,7 @@ Partial Public Class pnlLibElectricians
         End If
     End Sub
 
-    Public Sub Localize(Language As String)
+    Public Sub Localize(Language As String) Implements ILocalizable.Localize
         _Controls.Localize(Language)
         _xElectricians.Localize(Language, True)
     End Sub

@@ -239,7 +239,7 @@ Partial Class pnlLibNetMeteringPackages
     End Sub
 
     Friend WithEvents SplitMain As SplitContainer
-    Friend WithEvents MyTree As TreeView
+    Friend WithEvents MyTree As System.Windows.Forms.TreeView
     Friend WithEvents SplitGridAndImages As SplitContainer
     Protected WithEvents GridPackages As UltraGrid
     Friend WithEvents SplitTwoImages As SplitContainer

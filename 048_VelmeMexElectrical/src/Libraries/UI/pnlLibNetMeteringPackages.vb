@@ -23,13 +23,13 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
     Implements IHasHelp
     Implements IHasToolSet
     Implements IReceivesActions
-    Implements ILocalizable
+    Implements VelmeMex.WindowsForms.ILocalizable
     Implements IRaisesGenericEvent
 
     Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged
-    Public Event FocusRibbonTab(sender As IHasToolSet, RibbonTabKey As String) Implements IHasToolSet.FocusRibbonTab
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
     Public Event GetTool(ToolKey As String, ByRef MyTool As Tool) Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(Ribbon As Ribbon, SupportsDynamicHelp As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
     End Sub
@@ -104,7 +104,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         End Get
     End Property
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles("ElectricalInstallations\" & Name)
         End Get
@@ -171,7 +171,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
     Private Sub Reload()
     End Sub
 
-    Public Sub Localize(Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
         _Controls.Localize(Language)
         _xGridPackages.Localize(Language, True)
     End Sub
@@ -459,7 +459,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         End If
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
 #Region "GridPackages"
@@ -668,7 +668,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
 
     End Sub
 
-    Public Event DeleteRibbonGroupTools(ByVal sender As Toolsets.IHasToolSet, RibbonTabKey As String, GroupKey As String) Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
 
 End Class
 End Namespace

@@ -21,7 +21,7 @@ Partial Public Class pnlLibSwitchgearMaterials
     Implements IDataChanger
     Implements IHasHelp
     Implements IHasToolSet
-    Implements ILocalizable
+    Implements VelmeMex.WindowsForms.ILocalizable
     Implements IRaisesGenericEvent
     Implements IReceivesActions
     Implements IPanelWithVdraw
@@ -43,7 +43,7 @@ Partial Public Class pnlLibSwitchgearMaterials
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
-    Public Sub UpdateMyToolset(ByVal toolKey As String, ByVal e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ByVal toolKey As String, ByVal e As ToolStateChangedEventArgs) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateMyToolset
         ToolSet.UpdateToolState(toolKey, e)
         Select Case toolKey
             Case "ViewFavorites"
@@ -111,11 +111,11 @@ Partial Public Class pnlLibSwitchgearMaterials
         End If
     End Sub
 
-    Public Sub Localize(ByVal Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(ByVal Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
         _Controls.Localize(Language)
     End Sub
 
-    Public ReadOnly Property ResxFiles As System.Collections.Generic.List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As System.Collections.Generic.List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return VelmeMex.Localization.ResourceFiles.GetResxFiles(Me.Name)
         End Get

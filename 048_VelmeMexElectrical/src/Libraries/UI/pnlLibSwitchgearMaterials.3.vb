@@ -146,7 +146,7 @@ Partial Public Class pnlLibSwitchgearMaterials
 
 #Region " Favorites "
 
-    Public Sub AddToFavorites() Implements IReceivesActions.AddToFavorites
+    Public Sub AddToFavorites()
         If _ActiveMaterial Is Nothing Then Exit Sub
         ' Prevents duplicates: a material that is already a favourite is ignored.
         If _libUserMaterials.IsMaterialFavorite(_ActiveMaterial) = True Then Exit Sub

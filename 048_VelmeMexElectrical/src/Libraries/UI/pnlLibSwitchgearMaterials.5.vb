@@ -428,10 +428,10 @@ Partial Public Class pnlLibSwitchgearMaterials
         ' The Bravotix build loads BravotixImage instead of Image. Both paths are relative to the
         ' SwitchgearMaterials folder.
         If ForBravotix Then
-            Return Utils.GetImage($"SwitchgearMaterials\{fav.Reference.BravotixImage}")
+            Return VelmeMex.Imaging.Utils.GetImage($"SwitchgearMaterials\{fav.Reference.BravotixImage}")
         End If
 
-        Return Utils.GetImage($"SwitchgearMaterials\{fav.Reference.Image}")
+        Return VelmeMex.Imaging.Utils.GetImage($"SwitchgearMaterials\{fav.Reference.Image}")
     End Function
 
     Private Sub DBGridFavorites_DoubleClickRow(sender As Object, e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) _

@@ -23,7 +23,6 @@ Partial Public Class pnlLibSwitchgearMaterials
     Inherits System.Windows.Forms.UserControl
     Implements IDataChanger, IHasHelp, ILocalizable, IRaisesGenericEvent, IReceivesActions, IHasToolSet, IPanelWithVdraw
 
-    Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 
 
     Private Sub UrlClipPaste()

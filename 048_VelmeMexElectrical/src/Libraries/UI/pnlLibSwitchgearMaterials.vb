@@ -30,12 +30,6 @@ Namespace Libraries.UI
         ''' Each event implements an interface member, so its delegate type must stay the one that
         ''' interface declares, or the Implements clause stops compiling.
         ''' </summary>
-        Public Event DataChanged As VelmeMex.Undo.IDataChanger.DataChangedEventHandler Implements VelmeMex.Undo.IDataChanger.DataChanged
-        Public Event FocusRibbonTab As VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
-        Public Event GetTool As VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetTool
-        Public Event UpdateVisualisedToolset As VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
-        Public Event GenericEvent As VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
-        Public Event DeleteRibbonGroupTools As VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
 
 #Region "Private   Fields"
 

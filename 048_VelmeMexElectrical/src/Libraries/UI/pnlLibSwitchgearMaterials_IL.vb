@@ -446,13 +446,13 @@ Namespace Libraries.UI
 					_IsClipboard = False
 					Select Case True
 						Case Me.MyTree.SelectedNode.Tag.GetType Is GetType(MaterialCategory)
-							Util.ClipboardSetData(Me.MyTree.SelectedNode.Tag.GetType.Name, XMLSerializer.Serialize(Me.MyTree.SelectedNode.Tag))
+							VelmeMex.WindowsForms.Util.ClipboardSetData(Me.MyTree.SelectedNode.Tag.GetType.Name, XMLSerializer.Serialize(Me.MyTree.SelectedNode.Tag))
 
 							Dim mc As MaterialCategory = CType(Me.MyTree.SelectedNode.Tag, MaterialCategory)
 
 							changes.Add(UndoableChange.RemoveFromList(mc, SwitchgearMaterials.SharedLib.MaterialCategories))
 						Case Me.MyTree.SelectedNode.Tag.GetType Is GetType(MaterialSubCategory)
-							Util.ClipboardSetData(Me.MyTree.SelectedNode.Tag.GetType.Name, XMLSerializer.Serialize(Me.MyTree.SelectedNode.Tag))
+							VelmeMex.WindowsForms.Util.ClipboardSetData(Me.MyTree.SelectedNode.Tag.GetType.Name, XMLSerializer.Serialize(Me.MyTree.SelectedNode.Tag))
 
 							Dim msc As MaterialSubCategory = CType(Me.MyTree.SelectedNode.Tag, MaterialSubCategory)
 
@@ -463,13 +463,13 @@ Namespace Libraries.UI
 							' accepts only when a Material node is selected.
 							If Me.GridDetails.Focused AndAlso Me.GridDetails.ActiveRow IsNot Nothing Then
 								'-- If Focus is in MaterialDetails Collection save only selected Material Detail
-								Util.ClipboardSetData(Me.GridDetails.ActiveRow.ListObject.GetType.Name, XMLSerializer.Serialize(Me.GridDetails.ActiveRow.ListObject))
+								VelmeMex.WindowsForms.Util.ClipboardSetData(Me.GridDetails.ActiveRow.ListObject.GetType.Name, XMLSerializer.Serialize(Me.GridDetails.ActiveRow.ListObject))
 
 								changes.Add(UndoableChange.RemoveFromList(Me.GridDetails.ActiveRow.ListObject,
 																		   _ActiveMaterial.MaterialDetails))
 							Else
 								'-- else save overall Material
-								Util.ClipboardSetData(Me.MyTree.SelectedNode.Tag.GetType.Name, XMLSerializer.Serialize(Me.MyTree.SelectedNode.Tag))
+								VelmeMex.WindowsForms.Util.ClipboardSetData(Me.MyTree.SelectedNode.Tag.GetType.Name, XMLSerializer.Serialize(Me.MyTree.SelectedNode.Tag))
 								changes.Add(UndoableChange.RemoveFromList(_ActiveMaterial, _ActiveMaterial.SubCategory.Materials))
 							End If
 
@@ -511,17 +511,17 @@ Namespace Libraries.UI
 					' missing selection throws, the Catch handles it, and the function returns
 					' False.
 					Case CanEdit AndAlso Me.MyTree.SelectedNode IsNot Nothing AndAlso Me.MyTree.SelectedNode.Tag IsNot Nothing AndAlso
-						 TypeOf Me.MyTree.SelectedNode.Tag Is VelmeMex.Models.Category AndAlso Util.ClipboardContainsData(GetType(MaterialCategory).Name)
+						 TypeOf Me.MyTree.SelectedNode.Tag Is VelmeMex.Models.Category AndAlso VelmeMex.WindowsForms.Util.ClipboardContainsData(GetType(MaterialCategory).Name)
 						Return True
 					' Paste rules go one level down: a voltage category takes a MaterialCategory,
 					' a MaterialCategory takes a MaterialSubCategory, a subcategory takes a
 					' Material, and a Material takes MaterialDetails.
-					Case Me.MyTree.SelectedNode.Tag.GetType Is GetType(MaterialCategory) AndAlso Util.ClipboardContainsData(GetType(MaterialSubCategory).Name)
+					Case Me.MyTree.SelectedNode.Tag.GetType Is GetType(MaterialCategory) AndAlso VelmeMex.WindowsForms.Util.ClipboardContainsData(GetType(MaterialSubCategory).Name)
 						Return True
-					Case Me.MyTree.SelectedNode.Tag.GetType Is GetType(MaterialSubCategory) AndAlso Util.ClipboardContainsData(GetType(Material).Name)
+					Case Me.MyTree.SelectedNode.Tag.GetType Is GetType(MaterialSubCategory) AndAlso VelmeMex.WindowsForms.Util.ClipboardContainsData(GetType(Material).Name)
 						Return True
 					Case Else
-						Return Me.MyTree.SelectedNode.Tag.GetType Is GetType(Material) AndAlso Util.ClipboardContainsData(GetType(MaterialDetails).Name)
+						Return Me.MyTree.SelectedNode.Tag.GetType Is GetType(Material) AndAlso VelmeMex.WindowsForms.Util.ClipboardContainsData(GetType(MaterialDetails).Name)
 				End Select
 			Catch ex As Exception
 				Return False

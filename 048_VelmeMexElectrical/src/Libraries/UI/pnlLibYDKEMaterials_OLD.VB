@@ -18,14 +18,14 @@ Public Class pnlLibYDKEMaterials_OLD
     Private lChangeByCode As Boolean
 
     Public Event DataChanged(cmd As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
-    Public Event FocusRibbonTab(RibbonTabKey As String, sender As Object) Implements IHasToolSet.FocusRibbonTab
-    Public Event GetTool(ToolKey As String, ByRef ToolText1 As String, ToolText2 As String, ToolDescription As String, ByRef Enabled As Boolean, ByRef Visible As Boolean) Implements Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(TB As UltraToolbarsManager, lReset As Boolean) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
+    Public Event GetTool As Toolsets.IHasToolSet.GetToolEventHandler Implements Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
-    Public Overloads Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As Toolsets.ToolStateChangedEventArgs)
+    Public Overloads Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As Toolsets.ToolStateChangedEventArgs) Implements Toolsets.IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
     End Sub
-    Public Event GenericEvent(sender As Object, arg As Object) Implements WindowsForms.IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements WindowsForms.IRaisesGenericEvent.GenericEvent
 
     Public Event RowDoubleClick(sender As Object, ListObject As YDKE_Material)
 

@@ -23,7 +23,7 @@ Public Class pnlLibYDKEPersonnel_OLD
     Implements IHasToolSet
     Implements IRaisesGenericEvent
     Implements IReceivesActions
-    Implements ILocalizable
+    Implements VelmeMex.WindowsForms.ILocalizable
     Implements IHasHelp
 
 #Region "Events"
@@ -32,19 +32,19 @@ Public Class pnlLibYDKEPersonnel_OLD
     Public Event DataChanged(cmd As Undo.Command, sender As Object) _
         Implements IDataChanger.DataChanged
 
-    Public Event FocusRibbonTab(sender As Object, TabText As String, lUpdateVisualisedToolset As Boolean) _
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler _
         Implements IHasToolSet.FocusRibbonTab
 
-    Public Event GetTool(sender As Object, Key As String, ByRef lFound As Boolean, ByRef foundTool As Tool) _
+    Public Event GetTool As IHasToolSet.GetToolEventHandler _
         Implements IHasToolSet.GetTool
 
-    Public Event UpdateVisualisedToolset(sender As Object, lUpdateImages As Boolean) _
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler _
         Implements IHasToolSet.UpdateVisualisedToolset
 
     Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler _
         Implements IHasToolSet.DeleteRibbonGroupTools
 
-    Public Event GenericEvent(sender As Object, eventname As String, arg As Object) _
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler _
         Implements IRaisesGenericEvent.GenericEvent
 
     Public Event RowDoubleClick(sender As Object, ListObject As YDKE_Employee)
@@ -119,7 +119,7 @@ Public Class pnlLibYDKEPersonnel_OLD
         End Get
     End Property
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return Localization.ResourceFiles.GetResxFiles("ElectricalInstallations\" & Name)
         End Get
@@ -210,7 +210,7 @@ Public Class pnlLibYDKEPersonnel_OLD
 
 #Region "ILocalizable Implementation"
 
-    Public Sub Localize(Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
         _Controls.Localize(Language)
         _xPersonnel.Localize(Language, True)
     End Sub
@@ -274,7 +274,7 @@ Public Class pnlLibYDKEPersonnel_OLD
 
             Case "addpicturefromclipboard"
                 Dim Person As YDKE_Employee = GridPersonnel.ActiveRow.ListObject
-                Dim clipboardImage As Image = Util.ClipboardGetImage
+                Dim clipboardImage As Image = VelmeMex.WindowsForms.Util.ClipboardGetImage
                 Dim ImageChange As UndoableChange
                 If clipboardImage IsNot Nothing Then
                     ' Clipboard images are resized to 400 by 300 before being written to a

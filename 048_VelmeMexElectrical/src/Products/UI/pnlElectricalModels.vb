@@ -14,7 +14,7 @@ Public Class pnlElectricalModels
     Implements VelmeMex.Products.UI.IModelMainPanel
     Implements IRaisesGenericEvent
     Implements IReceivesActions
-    Implements ILocalizable
+    Implements VelmeMex.WindowsForms.ILocalizable
 
     Public Property pnlProducts As VelmeMex.Products.UI.IProductsContainer Implements VelmeMex.Products.UI.IModelMainPanel.pnlProducts
     Private WithEvents _xModels As WindowsForms.XGrid
@@ -196,17 +196,17 @@ Public Class pnlElectricalModels
         Sketches.Util.Update3DDrawing(Me.ActiveModel, vd, RenderMode, Nothing)
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements ILocalizable.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
-    Public Sub Localize(Language As String) Implements ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements VelmeMex.WindowsForms.ILocalizable.Localize
         UnitsFunctions.ChangeUnitLabelsToProjectUnits(pnlProducts.Units, Me)
         _xControls.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(False)
         _xControls.Localize(Language)
         _xModels.Localize(Language, True)
     End Sub
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             ' The lookup uses Me.Name, which InitializeComponent sets to "pnlPlumbingModels".
             Return ResourceFiles.GetResxFiles(Me.Name)

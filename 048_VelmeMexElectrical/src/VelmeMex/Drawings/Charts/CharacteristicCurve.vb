@@ -21,7 +21,7 @@ Namespace Global.VelmeMex.Drawings.Charts
         ''' closed curves (bands) also get a solid translucent fill.
         ''' </summary>
         Sub New(Device As IProtectiveDeviceCurves, Chart As CharacteristicsChart, Optional Mode As CurvesTypes = CurvesTypes.Tripping, Optional penWidth As Double = 0.3,
-                Optional cPenColor As Color = Nothing, Optional LineType As Constants.LineTypes = Constants.LineTypes.Continuous, Optional cLineWeight As Integer = 0, Optional FillAlpha As Integer = 50)
+                Optional cPenColor As Color = Nothing, Optional LineType As Constants.LineTypes = Constants.LineTypes.SOLID, Optional cLineWeight As Integer = 0, Optional FillAlpha As Integer = 50)
             _Chart = Chart
             _PenWidth = penWidth
             If cPenColor <> Nothing Then _PenColor = cPenColor
@@ -48,7 +48,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             ' polylines and labels.
             FiguresGroup.ClearFigures(True)
 
-            Dim Pline = Document.CreatePline(True, Constants.PenColors.ByUsefulParameters, CSng(PenWidth), "0", PolylineOnChart.gPoints.ToArray, VelmeMex.Geometry.Polyline.ClosedFlagArgument.Auto, False, Nothing, Constants.LineTypes.Continuous, 1, "")
+            Dim Pline = Document.CreatePline(True, Constants.PenColors.ByUsefulParameters, CSng(PenWidth), "0", PolylineOnChart.gPoints.ToArray, VelmeMex.Geometry.Polyline.ClosedFlagArgument.Auto, False, Nothing, Constants.LineTypes.SOLID, 1, "")
             Pline.PenColor.SystemColor = PenColor
             ' The line type is looked up by the enum's name, so the document must hold a line type
             ' of that name.
@@ -84,7 +84,7 @@ Namespace Global.VelmeMex.Drawings.Charts
                         Dim p4 = p3.Polar(Math.PI / 2, 20)
                         p4.y = DirectCast(_Chart, CharacteristicsChart).TransformY(_Chart.Axes.Ymax) + 5
 
-                        Dim pl1 = Document.CreateLine(True, Constants.PenColors.ByBlock, 0, "", p3, p4, Constants.LineTypes.Continuous)
+                        Dim pl1 = Document.CreateLine(True, Constants.PenColors.ByBlock, 0, "", p3, p4, Constants.LineTypes.SOLID)
                         FiguresGroup.AddFigure(pl1)
                         Dim pt1 = Document.CreateText(True, _AdditionalTag, p4, _Chart.Axes.AxesValuesTextHeight, 0, Constants.PenColors.BlueLagoon, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerBottom, "0", 0)
                         ' Overrides the BlueLagoon pen so the label takes the curve's colour.
@@ -98,7 +98,7 @@ Namespace Global.VelmeMex.Drawings.Charts
                         Dim p2 = p1.Polar(0, 20)
                         p2.x = DirectCast(_Chart, CharacteristicsChart).TransformX(_Chart.Axes.Xmax) + 5
 
-                        Dim pl1 = Document.CreateLine(True, Constants.PenColors.ByBlock, 0, "", p1, p2, Constants.LineTypes.Continuous)
+                        Dim pl1 = Document.CreateLine(True, Constants.PenColors.ByBlock, 0, "", p1, p2, Constants.LineTypes.SOLID)
                         pl1.PenColor.SystemColor = _PenColor
                         FiguresGroup.AddFigure(pl1)
                         ' The label starts half a text height past the leader end and is centred

@@ -460,7 +460,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             ' N1 and N2 use the current culture, so separators vary; 1234.56 shows as "1,234.6"
             ' under en-US.
             If Time Then Text = Text & " / " & _Axes.YAxisSymbol & " = " & NaturalPoint.Y.ToString("N2") & " " & _Axes.YAxisUnit
-            Dim p As Geometry.Point = TransPoint.Polar(-pi / 2, Me.Axes.AxesValuesTextHeight * 1.7)
+            Dim p As Geometry.Point = TransPoint.Polar(-System.Math.PI / 2, Me.Axes.AxesValuesTextHeight * 1.7)
             Dim t As New vdText(Document, Text, p.TogPoint, Me.Axes.AxesValuesTextHeight)
             t.HorJustify = VectorDraw.Professional.Constants.VdConstHorJust.VdTextHCenter
             t.VerJustify = VectorDraw.Professional.Constants.VdConstVerJust.vdTextVTop
@@ -507,11 +507,11 @@ Namespace Global.VelmeMex.Drawings.Charts
 
         Private Function GetCrossFigures(Document As VectorDraw.Professional.vdObjects.vdDocument, Radius As Double, Point As Geometry.Point, Color As System.Drawing.Color, LineWeight As VectorDraw.Professional.Constants.VdConstLineWeight) As List(Of VectorDraw.Professional.vdFigures.vdLine)
 
-            Dim p1 As Geometry.Point = Point.Polar(pi / 2, Radius / 2)
-            Dim p2 As Geometry.Point = Point.Polar(3 * pi / 2, Radius / 2)
+            Dim p1 As Geometry.Point = Point.Polar(System.Math.PI / 2, Radius / 2)
+            Dim p2 As Geometry.Point = Point.Polar(3 * System.Math.PI / 2, Radius / 2)
 
             Dim p3 As Geometry.Point = Point.Polar(0, Radius / 2)
-            Dim p4 As Geometry.Point = Point.Polar(pi, Radius / 2)
+            Dim p4 As Geometry.Point = Point.Polar(System.Math.PI, Radius / 2)
 
             Dim Lines As New List(Of VectorDraw.Professional.vdFigures.vdLine)
 
