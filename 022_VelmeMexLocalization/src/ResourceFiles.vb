@@ -209,6 +209,7 @@ Public Class ResourceFiles
     ''' langres\ObjectInfo for "Main_*.resx", which also matches "Main_Extra_Greek.resx".
     ''' </summary>
     Public Shared Function GetResxFiles(ByVal ResourceFileBaseName As String) As List(Of String)
+        ResourceFileBaseName = ResourceFileBaseName.Replace("\"c, Path.DirectorySeparatorChar)
         Dim fullPath As String = Path.Combine(Path.Combine(ExecutingFolder, "langres"), Path.GetDirectoryName(ResourceFileBaseName))
 
         Dim di As New DirectoryInfo(fullPath)
@@ -333,7 +334,7 @@ Public Class ResourceFiles
             XMLFile = XMLFile & ".resx"
         End If
 
-        Dim resxPath = IO.Path.Combine(IO.Path.Combine(ExecutingFolder, "langres"), XMLFile)
+        Dim resxPath = IO.Path.Combine(IO.Path.Combine(ExecutingFolder, "langres"), XMLFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         If Not File.Exists(resxPath) Then
             Return New Dictionary(Of String, String)
@@ -357,7 +358,7 @@ Public Class ResourceFiles
         If Not xmlFile.ToLowerInvariant.EndsWith(".resx") Then
             xmlFile = xmlFile & ".resx"
         End If
-        Dim resxPath = IO.Path.Combine(IO.Path.Combine(ExecutingFolder, "langres"), xmlFile)
+        Dim resxPath = IO.Path.Combine(IO.Path.Combine(ExecutingFolder, "langres"), xmlFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
         Return resxPath
     End Function

@@ -47,9 +47,8 @@ Partial Class pnlStartPage
         ' of the main menu; the main form takes it off again.
         Dim lic As New RibbonGroup("GroupLicense", ToolCaption("GroupLicense", "License", "Άδεια χρήσης"))
         For Each cmd In License.CommandSet
-            Dim b = LinkButton("L" & cmd, SplitWords(cmd), SplitWords(cmd), "Common\key_page_32.png")
-            b.Visible = License.CommandIsAvailable(cmd)
-            lic.Tools.Add(b)
+            ' Which of them show is set by RefreshLicenseButtons once the licence is read.
+            lic.Tools.Add(LinkButton("L" & cmd, SplitWords(cmd), SplitWords(cmd), "Common\key_page_32.png"))
         Next
         lic.Tools.Add(LinkButton("Purchase", "Purchase", "Αγορά", "Common\key_32.png"))
         lic.Visible = False

@@ -1,3 +1,4 @@
+Namespace Elements
 ''' <summary>
 ''' Who added a surface of a room: the user, the surface discoverer from the building model, the
 ''' discovery of openings, or the razor that cuts surfaces.
@@ -8,3 +9,4 @@ Public Enum AddedBy
     Discovery = 2
     Razor = 3
 End Enum
+End Namespace

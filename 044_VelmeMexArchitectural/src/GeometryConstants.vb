@@ -15,4 +15,12 @@ Public Module GeometryConstants
     Public Function DToR(nDegrees As Double, Optional truncate As Boolean = False) As Double
         Return Global.VelmeMex.Geometry.Angle.DToR(nDegrees, truncate)
     End Function
+
+    ''' <summary>
+    ''' Radians to degrees (see Geometry.Angle.RToD): RToD(Math.PI) or (Math.PI).RToD.
+    ''' </summary>
+    <Extension()>
+    Public Function RToD(nRadians As Double, Optional truncate As Boolean = False) As Double
+        Return Global.VelmeMex.Geometry.Angle.RToD(nRadians, truncate)
+    End Function
 End Module

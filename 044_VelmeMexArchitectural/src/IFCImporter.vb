@@ -121,7 +121,7 @@ Public MustInherit Class IFCExporter
         comp = New vdIFCComponent
         ' The file declares meters as its length unit, so every quantity tagged
         ' UTEN_LENGTHUNIT is read as meters.
-        document = comp.New(vdIFC.LengthUnits.LUNIT_METER)
+        document = comp.[New](vdIFC.LengthUnits.LUNIT_METER)
         dc = New vdDocumentComponent
     End Sub
 

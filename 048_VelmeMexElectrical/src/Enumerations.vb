@@ -53,4 +53,13 @@ Public Enum NodeTypeID
     MediumVoltage = 1
     DCBox = 2
     ACBox = 3
+    ''' <summary>No voltage level set yet.</summary>
+    NotDefined = -1
+    HighVoltage = 4
+    ''' <summary>Low voltage levels a board may also be given: extra-low (SELV/PELV) and power (low-voltage power) boards.</summary>
+    ExtraLowVoltage = 5
+    Powervoltage = 6
+    ''' <summary>The cables library's views: the feeder (circuit) cables and the cable types.</summary>
+    Feeder = 7
+    Cable = 8
 End Enum

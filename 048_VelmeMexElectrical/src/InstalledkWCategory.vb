@@ -6,5 +6,4 @@ Public Enum InstalledkWCategory
     Machineries = 2
     ''' <summary>No category chosen: the load counts in every category.</summary>
     AllYears = 0
-= 2
 End Enum

@@ -1452,6 +1452,12 @@ Public Class Point
         CircleFilled = 4
         ''' <summary>An X drawn at the given size, for marks that must stand out.</summary>
         bigX = 5
+        ''' <summary>A small filled dot.</summary>
+        Dot = 6
+        ''' <summary>A short horizontal stroke, a minus sign.</summary>
+        SubtractionSign = 7
+        ''' <summary>A circle outline: the same mark as CircleOutline.</summary>
+        Circle = CircleOutline
     End Enum
 
     Public Enum PointOrder

@@ -30,6 +30,8 @@ Partial Public Class Polyline
         AddClosingVertex = Closed
         ''' <summary>Open, ending at its last vertex: the same as Open.</summary>
         OpenedByVertexes = Open
+        ''' <summary>Closed and filled: closed, the fill is the caller's.</summary>
+        ClosedFill = Closed
     End Enum
 
 End Class

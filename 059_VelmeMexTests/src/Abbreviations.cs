@@ -19,7 +19,10 @@ namespace VelmeMex.Tests
     /// <summary>
     /// Provide accessors that improve code descriptiveness when accessing application components in tests.
     /// Examples: app, frm, project.
+    /// Marked as a Visual Basic module, so VB tests that import VelmeMex.Tests call its members
+    /// unqualified (Click..., frm), as they call those of their own modules.
     /// </summary>
+    [Microsoft.VisualBasic.CompilerServices.StandardModule]
     public static class Abbreviations
     {
         /// <summary>

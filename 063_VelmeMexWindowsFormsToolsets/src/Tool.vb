@@ -111,6 +111,7 @@ Public MustInherit Class Tool
         Small = Normal
         Regular = Normal
         Medium = Normal
+        Small_16 = Normal
     End Enum
 
     Protected _Size As ToolSize

@@ -501,9 +501,10 @@ namespace VectorDraw.Professional.vdFigures
         public override gPoints GetDefinitionPoints() { return VertexList; }
         public override void Transformby(Matrix m) { foreach (var p in VertexList) m.TransformRefPt(p); }
 
-        /// <summary>Replaces the mesh with a UV sphere of nLat bands and nLong segments around the centre.</summary>
-        public void CreateSphere(gPoint center, double radius, int nLat, int nLong)
+        /// <summary>Replaces the mesh with a UV sphere of nLat bands and nLong segments around the centre; false for a radius that is not positive.</summary>
+        public bool CreateSphere(gPoint center, double radius, int nLat, int nLong)
         {
+            if (center == null || !(radius > 0)) return false;
             nLat = Math.Max(2, nLat); nLong = Math.Max(3, nLong);
             VertexList = new gPoints(); FaceList = new List<int>();
             for (int i = 0; i <= nLat; i++)
@@ -521,6 +522,7 @@ namespace VectorDraw.Professional.vdFigures
                     int a = i * nLong + j + 1, b = i * nLong + (j + 1) % nLong + 1;
                     AddFaceItem(a, b, b + nLong, a + nLong, -1);
                 }
+            return true;
         }
 
         /// <summary>One vd3DFace per face, with four corners each.</summary>

@@ -18,5 +18,7 @@ Public Enum PropertyCategory
 	<LocalizedTexts("Ground", "Έδαφος")> Ground
 	<LocalizedTexts("Geometry", "Γεωμετρία")> Geometry
 	<LocalizedTexts("Other", "Λοιπά")> Rest
+	<LocalizedTexts("Analysis", "Ανάλυση")> Analysis
+	<LocalizedTexts("Drawing", "Σχέδιο")> Drawing
 End Enum
 End Namespace

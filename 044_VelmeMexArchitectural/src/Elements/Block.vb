@@ -9,7 +9,7 @@ Public Class Block
     ''' <summary>
     ''' A global identifier for this block
     ''' </summary>
-    Public Property guid As System.Guid = System.Guid.NewGuid
+    Public Property guid As System.Guid = System.Guid.NewGuid Implements ISerializable.guid
 
     Private _Name As New TString("")
 

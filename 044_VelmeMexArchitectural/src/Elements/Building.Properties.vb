@@ -800,7 +800,7 @@ Partial Public Class Building
     Public Function GetElement(Of T)(ByVal name As String) As T
         ' CType throws InvalidCastException when the named element is not a T. No match returns
         ' Nothing.
-        Return CType(GetElement(name), T)
+        Return CType(CObj(GetElement(name)), T)
     End Function
 
     ''' <summary>Returns the first element with that name. Nothing if none matches</summary>

@@ -107,9 +107,9 @@ Partial Public Class Building
     Public ReadOnly Property LengthUnit() As Integer
         Get
             ' Without Units the length unit is centimetres.
-            If Units Is Nothing Then Return [Enum].Unit.Centimeter
+            If Units Is Nothing Then Return VelmeMex.Units.Length.cm
 
-            Return Units.Unit([Enum].Magnitude.Length)
+            Return Units.Unit(VelmeMex.Units.Categories.Length)
 
         End Get
     End Property

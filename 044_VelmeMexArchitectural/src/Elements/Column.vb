@@ -227,7 +227,7 @@ Namespace Elements
 #Region "Methods: graphics/UI"
 
         Public Overrides Function GetOutline(Document As vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As List(Of vdFigure)
-            Return {_Bottom.ToVdPolyline(Document, ClosedFlagArgument:=Polyline.ClosedFlagArgument.Closed)}.Cast(Of vdFigure).ToList()
+            Return {_Bottom.ToVdPolyline(Document, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)}.Cast(Of vdFigure).ToList()
         End Function
 
         Public Overrides Function GetSketch(document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, Optional forFloor As Floor = Nothing) As Sketch

@@ -8,7 +8,7 @@ Namespace Elements
 Public Class CompositeWallSettings
     Implements ISerializable
 
-    Public Property guid As Guid = Guid.NewGuid()
+    Public Property guid As Guid = Guid.NewGuid() Implements ISerializable.guid
 
     Public Property WallConstructionType As New ObjectReference
     Public Property AddWallTopThermalBridge As New TBoolean(True)

@@ -188,10 +188,10 @@ Namespace Elements
 			End Get
 		End Property
 
-		Public Sub SetError(ByVal err As String)
+		Public Sub SetError(ByVal err As String) Implements IHasErrorInfo.SetError
 			_errInfo.SetError(err)
 		End Sub
-		Public Sub SetPropertyError(ByVal propertyPath As String, ByVal err As String)
+		Public Sub SetPropertyError(ByVal propertyPath As String, ByVal err As String) Implements IHasErrorInfo.SetPropertyError
 			_errInfo.SetPropertyError(propertyPath, err)
 		End Sub
 

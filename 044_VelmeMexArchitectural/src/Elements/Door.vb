@@ -462,7 +462,7 @@ Public Class Door
         Dim topElevation As Double = Floor.Elevation
         p.Z = topElevation
 
-        Dim PL As vdPolyline = p.ToVdPolyline(document, closedStatus:=Polyline.ClosedFlagArgument.Closed)
+        Dim PL As vdPolyline = p.ToVdPolyline(document, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)
         PL.PenColor.IsForGround = True
         PL.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties
         PL.HatchProperties.FillColor.AlphaBlending = 100

@@ -195,12 +195,17 @@ Public MustInherit Class Element
     End Property
 
     ''' <summary>
-    ''' The points other elements snap to; the grips by default.
+    ''' The points other elements snap to: those the element's geometry update sets, the grips
+    ''' until it sets any.
     ''' </summary>
-    Public Overridable ReadOnly Property SnapPoints As List(Of aPoint)
+    Public Overridable Property SnapPoints As List(Of aPoint)
         Get
+            If _SnapPoints IsNot Nothing AndAlso _SnapPoints.Count > 0 Then Return _SnapPoints
             Return Grips
         End Get
+        Set(value As List(Of aPoint))
+            _SnapPoints = If(value, New List(Of aPoint))
+        End Set
     End Property
 
     ''' <summary>

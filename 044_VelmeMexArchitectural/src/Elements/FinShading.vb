@@ -10,12 +10,12 @@ Namespace Elements
     Private _guid As System.Guid = System.Guid.NewGuid()
     Private _Surface As New ObjectReference
 
-    Private _LeftType As New TInteger(undefinedValue:=1)
+    Private _LeftType As New TInteger(value:=1)
     Private _LeftShadingElement As New ObjectReference
     Private _LeftShadeLine As Line
     Private _LeftNotes As New TString(PropertyType:=SchemaInfo.PropType.MultilineText)
 
-    Private _RightType As New TInteger(undefinedValue:=1)
+    Private _RightType As New TInteger(value:=1)
     Private _RightShadingElement As New ObjectReference
     Private _RightShadeLine As Line
     Private _RightNotes As New TString(PropertyType:=SchemaInfo.PropType.MultilineText)
@@ -97,7 +97,7 @@ Namespace Elements
         ' of that offset to the footprint midpoint. E.g. offset 2 and distance 4 give Atan(0.5) ≈
         ' 0.464 rad. Needs LeftShadeLine and Surface to be set.
         Dim pointOnRoof As Point = LeftShadeLine.ToPoint.GetProjection(Surface.FootPrint,
-                                                                      infiniteLine:=True)
+                                                                      ExtendLineToInfinity:=True)
         If pointOnRoof Is Nothing Then Return 0
         Dim verticalDistance = pointOnRoof.Distance2D(LeftShadeLine.ToPoint)
         Dim groundDistance = pointOnRoof.Distance2D(Surface.FootPrint.MidPoint)
@@ -145,7 +145,7 @@ Namespace Elements
     Public ReadOnly Property RightShadeAngleRad As Double
       Get
         Dim pointOnRoof As Point = RightShadeLine.ToPoint.GetProjection(Surface.FootPrint,
-                                                                      infiniteLine:=True)
+                                                                      ExtendLineToInfinity:=True)
         If pointOnRoof Is Nothing Then Return 0
         Dim verticalDistance = pointOnRoof.Distance2D(RightShadeLine.ToPoint)
         Dim groundDistance = pointOnRoof.Distance2D(Surface.FootPrint.MidPoint)

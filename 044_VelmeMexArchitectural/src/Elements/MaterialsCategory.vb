@@ -30,7 +30,7 @@ Namespace Elements
       End Set
     End Property
 
-    Private _ID As New TInteger(prec:=1)
+    Private _ID As New TInteger(Increment:=1)
     Public Property ID As Integer
       Get
         Return _ID.Value
@@ -60,7 +60,7 @@ Namespace Elements
       End Set
     End Property
 
-    Private _AirFilmsCategory As New TBoolean(Type:=SchemaInfo.PropType.List, ListName:="YesNo")
+    Private _AirFilmsCategory As New TBoolean(PropertyType:=SchemaInfo.PropType.List, Format:="YesNo")
     Public Property AirFilmsCategory As Boolean
       Get
         Return _AirFilmsCategory.Value

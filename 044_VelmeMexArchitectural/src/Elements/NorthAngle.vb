@@ -14,7 +14,7 @@ Public Class NorthAngle
 #Region " Properties "
 
     Private _Point As New Point
-    Private _Size As TDoubleU = New TDoubleU(2, Units.MeasureUnitTypes.LenghtM, "", "N1", Decimal.MinValue, Decimal.MaxValue, 0.1D, "", "", True, "Cat_General", SchemaInfo.PropType.Number, False, "")
+    Private _Size As TDoubleU = New TDoubleU(2, VelmeMex.Units.Length.meter, "", "N1", Decimal.MinValue, Decimal.MaxValue, 0.1D, "", "", True, "Cat_General", SchemaInfo.PropType.Number, False, "")
     <DebuggerBrowsable(DebuggerBrowsableState.Never)>
     Private _ResourceFile As String = "Architectural.Elements.Northangle"
     Private _AngleSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "N1", Decimal.MinValue, Decimal.MaxValue, 0.1D, "", "", False, "Cat_General", SchemaInfo.PropType.Number, False, "")

@@ -101,7 +101,7 @@ Namespace Elements
         ''' assigning another instance's guid makes the two compare equal.
         ''' </summary>
         Private _guid As Guid = System.Guid.NewGuid
-        Public Property guid As Guid Implements IDLibItem.guid
+        Public Property guid As Guid Implements DataTypes.ISerializable.guid
             Get
                 Return _guid
             End Get
@@ -905,7 +905,7 @@ Namespace Elements
                 ' Only a positive UMax is checked; the default -1 and zero both skip it. For the
                 ' application with Id 27 no check is made and the returned group stays empty.
                 If UMax > 0.0 AndAlso U > UMax Then
-                    res.Validations.Add(New ValidationResult("U", ValidationResultStatus.Error, $"U > Umax"))
+                    res.Validations.Add(New ValidationResult("U", ValidationResultStatus.Fail, $"U > Umax"))
                 End If
 
             End If
@@ -945,7 +945,7 @@ Namespace Elements
             End Get
         End Property
 
-        Public Sub CheckForErrors() Implements IHasErrorInfo.CheckForErrors
+        Public Sub CheckForErrors()
             ' Both messages are cleared first, so a U that has come back within the limit leaves
             ' no stale error behind.
             SetError("")

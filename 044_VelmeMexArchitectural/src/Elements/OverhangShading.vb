@@ -14,7 +14,7 @@ Namespace Elements
       ''' A random unique number for the Shading
       ''' </summary>
       ''' <remarks>We use this number (guid) to recognize the shading in the undo list</remarks>
-      Public Property guid As Guid = Guid.NewGuid
+      Public Property guid As Guid = Guid.NewGuid Implements ISerializable.guid
 
       ''' <summary>
       ''' The (structure / architecture) surface (e.g. window opening) that the Shading refers to.

@@ -109,13 +109,15 @@ Namespace Elements
 
 #End Region
 
-    Public Overrides Function ToString() As String Implements IHasResources.ToString
+    Public Overrides Function ToString() As String
       Return Name
     End Function
 
-    Function get_ResourceFile() As String Implements IHasResources.get_ResourceFile
-      Return "Architectural.Elements.Rectangle"
-    End Function
+    ReadOnly Property ResourceFile As String Implements IHasResources.ResourceFile
+      Get
+        Return "Architectural.Elements.Rectangle"
+      End Get
+    End Property
 
 #Region "Properties"
 

@@ -304,13 +304,13 @@ Public Class Roof
         ' InvalidOperationException when there are no faces.
         Dim skeletonOffset = Faces.SelectMany(Function(f) f.Points).OrderBy(Function(p) p.Z).First.Z
         ' Eave edges are those whose midpoint lies at that lowest Z within 0.00001.
-        Return Faces.SelectMany(Function(f) f.Edges).Where(Function(l) l.MiddleZ.EqualTo(skeletonOffset, 0.00001)).ToArray
+        Return Faces.SelectMany(Function(f) f.Edges).Where(Function(l) TSystem.DoubleExtensions.EqualTo(l.MiddleZ, skeletonOffset, 0.00001)).ToArray
     End Function
     Public Function GetSkeletonLines() As Line()
         Dim skeletonOffset = Faces.SelectMany(Function(f) f.Points).OrderBy(Function(p) p.Z).First.Z
         ' Every edge not at eaves level counts as skeleton. Edges that LineComparer treats as
         ' equal, such as one listed by two faces, are kept once.
-        Return Faces.SelectMany(Function(f) f.Edges).Where(Function(l) Not l.MiddleZ.EqualTo(skeletonOffset, 0.00001)).Distinct(New LineComparer).ToArray
+        Return Faces.SelectMany(Function(f) f.Edges).Where(Function(l) Not TSystem.DoubleExtensions.EqualTo(l.MiddleZ, skeletonOffset, 0.00001)).Distinct(New LineComparer).ToArray
     End Function
     Public Function GetRidgeLines() As Line()
         Dim firstZ = Faces.SelectMany(Function(f) f.Points).OrderBy(Function(p) p.Z).First.Z

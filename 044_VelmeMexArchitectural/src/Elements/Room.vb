@@ -313,7 +313,7 @@ Namespace Elements
             Return GetSketch(Document, selected, sketchType, New List(Of String))
         End Function
 
-        Public Function GetSketch(document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, legendTexts As List(Of String)) As Sketches.Sketch
+        Public Overloads Function GetSketch(document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, legendTexts As List(Of String)) As Sketches.Sketch
             Dim S As New Sketch(Me)
             'Create areas
             If Polyline Is Nothing OrElse Not Polyline.Vertexes.Any Then Return S

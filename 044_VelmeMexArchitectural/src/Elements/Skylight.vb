@@ -132,7 +132,7 @@ Public Class Skylight
         Dim figures As New List(Of vdFigure)
 
         If selected Then
-            figures.Add(ExteriorPolyline.ToVdPolyline(Document, Color.FromArgb(0, 255, 0), VdConstLineWeight.lnWt100, Polyline.ClosedFlagArgument.Yes, Color.FromArgb(0, 200, 0)))
+            figures.Add(ExteriorPolyline.ToVdPolyline(Document, Color.FromArgb(0, 255, 0), VdConstLineWeight.lnWt100, Polyline.ClosedFlagArgument.Closed, Color.FromArgb(0, 200, 0)))
         Else
             figures.Add(ExteriorPolyline.ToVdPolyline(Document))
         End If
@@ -155,7 +155,7 @@ Public Class Skylight
 
         ' The face is lifted 0.01 in Z above the exterior outline.
         Dim figures As New List(Of vdFigure) From {
-            ExteriorPolyline.Copy.WithExtraZ(0.01).ToVdPolyline(Document, color, VdConstLineWeight.lnWt000, Polyline.ClosedFlagArgument.Yes, color, True)
+            ExteriorPolyline.Copy.WithExtraZ(0.01).ToVdPolyline(Document, color, VdConstLineWeight.lnWt000, Polyline.ClosedFlagArgument.Closed, color, True)
         }
 
         If MustSketchThermalBridges Then

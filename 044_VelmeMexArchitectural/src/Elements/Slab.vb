@@ -388,9 +388,9 @@ Public Class Slab
     Public Overrides Sub UpdateGeometry(Optional Args As Object = Nothing)
         ' The bounding box and snap points come from the outer outline only.
         _BoundingBox = New Box(OuterPolyline)
-        SnapPoints.Clear()
+        _SnapPoints.Clear()
         For Each p As Vertex In OuterPolyline.Vertexes
-            SnapPoints.Add(New aPoint(p, Me, aPoint.PointType.SlabOuterPolylinePoint))
+            _SnapPoints.Add(New aPoint(p, Me, aPoint.PointType.SlabOuterPolylinePoint))
         Next
     End Sub
 

@@ -638,7 +638,7 @@ Public Class Surface
     Public Property Orientation As Coordinates.Orientations
         'Returns Orientations.Horizontal if Surface is Horizontal 
         Get
-            If IsHorizontal Then Return Coordinates.Orientations.Horizontal
+            If IsHorizontal Then Return Coordinates.Orientations.HOR
             Dim b As Building = CType(Building, Building)
             If b Is Nothing Then b = Room.Floor.Building
             Return GetNormalizedOrientation(AngleDegrees, b.NorthAngleDegrees)
@@ -648,7 +648,7 @@ Public Class Surface
             ' keeps its old direction, so checks based on OutVector, such as Faces(point), don't
             ' follow. Choosing Horizontal changes TiltType only and keeps the old angle.
             If AddedBy = AddedBy.SurfaceDiscoverer Then Throw New Exception("Setter of Surface.Orientation called for surface added by discoverer")
-            If value = Coordinates.Orientations.Horizontal Then
+            If value = Coordinates.Orientations.HOR Then
                 TiltType = SurfaceTiltType.Horizontal
             Else
                 TiltType = SurfaceTiltType.Vertical
@@ -1217,11 +1217,11 @@ Public Class Surface
     Public Function Validate() As IEnumerable(Of VelmeMex.TSystem.ComponentModel.Validations.ValidationResult)
         Dim validationResults As New List(Of VelmeMex.TSystem.ComponentModel.Validations.ValidationResult)
         If Math.Abs(Me.U) < 0.001 Then
-            validationResults.Add(New VelmeMex.TSystem.ComponentModel.Validations.ValidationResult(Label, VelmeMex.TSystem.ComponentModel.Validations.ValidationResultStatus.Error, "Η επιφάνεια έχει μηδενικό U"))
+            validationResults.Add(New VelmeMex.TSystem.ComponentModel.Validations.ValidationResult(Label, VelmeMex.TSystem.ComponentModel.Validations.ValidationResultStatus.Fail, "Η επιφάνεια έχει μηδενικό U"))
         End If
 
         If Math.Abs(Me.Area) < 0.001 Then
-            validationResults.Add(New VelmeMex.TSystem.ComponentModel.Validations.ValidationResult(Label, VelmeMex.TSystem.ComponentModel.Validations.ValidationResultStatus.Error, "Η επιφάνεια έχει μηδενικό εμβαδό"))
+            validationResults.Add(New VelmeMex.TSystem.ComponentModel.Validations.ValidationResult(Label, VelmeMex.TSystem.ComponentModel.Validations.ValidationResultStatus.Fail, "Η επιφάνεια έχει μηδενικό εμβαδό"))
         End If
         Return validationResults
     End Function

@@ -78,8 +78,8 @@ Public Class ThermalBridge
 
     Private _Room As New ObjectReference 'Only for surface
     Private _Surface As New ObjectReference 'Only for surface
-    Private _AddedBy As New TInteger(0, eAccess:=eAccess.Internal)
-    Private _ContactType As New TInteger(10, eAccess:=eAccess.Internal)
+    Private _AddedBy As New TInteger(0, PropertyType:=SchemaInfo.PropType.Undefined)
+    Private _ContactType As New TInteger(10, PropertyType:=SchemaInfo.PropType.Undefined)
     Private _UserSpecifiedLength As New TDouble()
     Private _TopBeforeRoof As New TDouble()
 
@@ -700,7 +700,7 @@ Public Class ThermalBridge
         Dim out = New List(Of ValidationResult)
         ' Length is rounded to 2 decimals, so a geometric length that rounds to 0.00 is reported
         ' as zero length.
-        If Math.Abs(Length) < 0.001 Then out.Add(New ValidationResult(ownerName & ", " & Name, ValidationResultStatus.Error, "Η θερμογέφυρα έχει μηδενικό μήκος"))
+        If Math.Abs(Length) < 0.001 Then out.Add(New ValidationResult(ownerName & ", " & Name, ValidationResultStatus.Fail, "Η θερμογέφυρα έχει μηδενικό μήκος"))
 
         Return out
     End Function

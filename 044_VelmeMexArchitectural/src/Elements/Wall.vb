@@ -281,6 +281,35 @@ Public Class Wall
         End Get
     End Property
 
+    ''' <summary>
+    ''' The heat-loss coefficient of the wall's construction type, W/m²K; 0 while it has none.
+    ''' </summary>
+    Public ReadOnly Property U As Double
+        Get
+            If ConstructionType Is Nothing Then Return 0
+            Return ConstructionType.U
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The highest U the wall's construction type may have, W/m²K; 0 while it has none.
+    ''' </summary>
+    Public ReadOnly Property Umax As Double
+        Get
+            If ConstructionType Is Nothing Then Return 0
+            Return ConstructionType.Umax
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The absolute height of the top of the wall (AbsoluteTop).
+    ''' </summary>
+    Public ReadOnly Property Top As Double
+        Get
+            Return AbsoluteTop
+        End Get
+    End Property
+
     Public Property ContactType As WallContactType
         Get
             Return CType(_ContactType.Value, WallContactType)

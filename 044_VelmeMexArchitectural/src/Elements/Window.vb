@@ -133,7 +133,7 @@ Namespace Elements
 		Public Function Get2DFigures(document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, addDimensions As Boolean, Optional DrawLength As Double = -1) As List(Of vdFigure)
 			'Selected=True indicates both that the base element is selected (color etc.) and that it must be enlarged
 			Dim res As New List(Of vdFigure)
-			Dim vdPlineO As vdPolyline = Polyline.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.SetClosedFlag, Nothing, False, "", Nothing)
+			Dim vdPlineO As vdPolyline = Polyline.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing)
 			If sketchType = Sketcher2D.SketchType.Normal Then
 				vdPlineO.PenColor.SystemColor = Color.Black
 			Else
@@ -245,10 +245,10 @@ Namespace Elements
 					Dim polyR As vdPolyline = GetRightFace().ToVdPolyline(d, color, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.AddClosingVertex, Nothing, False, "", Nothing)
 					' Both faces are raised by the floor elevation. This must happen before the
 					' connecting lines below are built from these vertices.
-					For Each v As Global.VelmeMex.Geometry.Vertex In polyL.VertexList
+					For Each v As VectorDraw.Geometry.Vertex In polyL.VertexList
 						v.Z += Floor.Elevation
 					Next
-					For Each v As Global.VelmeMex.Geometry.Vertex In polyR.VertexList
+					For Each v As VectorDraw.Geometry.Vertex In polyR.VertexList
 						v.Z += Floor.Elevation
 					Next
 					' Each left-face vertex is joined across the wall thickness, in the same
@@ -284,7 +284,7 @@ Namespace Elements
 	        ' itself.
 	        Dim pl As Polyline = New Polyline(Polyline)
 	        pl.Z = elevation
-	        Dim VDPolylineO As vdPolyline = pl.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.SetClosedFlag, Nothing, False, "", Nothing)
+	        Dim VDPolylineO As vdPolyline = pl.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing)
 	        VDPolylineO.PenColor.IsForGround = True
 	        VDPolylineO.HatchProperties = New vdHatchProperties
 	        VDPolylineO.HatchProperties.FillColor.AlphaBlending = 100

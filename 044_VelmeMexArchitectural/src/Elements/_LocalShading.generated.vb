@@ -82,7 +82,7 @@ Namespace Elements
             Me.Project = project
         End Sub
 
-        Public Property guid As System.Guid
+        Public Property guid As System.Guid Implements ISerializable.guid
             Get
                 Return _guid
             End Get

@@ -70,14 +70,14 @@ Namespace Libraries
             MyBase.New(type)
 
             Dim fname = String.Format("construction_types_{0}.lib", Applications.Application.GetBuildLanguage())
-            Filename = IO.Path.Combine(LibraryFolder(MyBase.Type), fname)
+            Filename = System.IO.Path.Combine(LibraryFolder(MyBase.Type), fname)
 
             _Units.Obj = units
 
             ' This only runs under the debugger for a local library without a .lib file. It builds
             ' the .lib from an .xml file of the same name.
-            If Debugger.IsAttached AndAlso Not IO.File.Exists(Filename) AndAlso (type = LibraryType.Local) Then
-                If IO.File.Exists(Filename.Replace(".lib", ".xml")) Then
+            If Debugger.IsAttached AndAlso Not System.IO.File.Exists(Filename) AndAlso (type = LibraryType.Local) Then
+                If System.IO.File.Exists(Filename.Replace(".lib", ".xml")) Then
                     'Save as default file
                     'construction_types_0.lib
                     Dim ds As New DataSet
@@ -91,7 +91,7 @@ Namespace Libraries
             ' A library whose type value is 9999 with no file yet is seeded with a "User"
             ' category. It holds copies of the subcategories of category 1 of the local library,
             ' so edits never touch the local library's objects.
-            If Not IO.File.Exists(Filename) AndAlso CType(type, Int32) = 9999 Then
+            If Not System.IO.File.Exists(Filename) AndAlso CType(type, Int32) = 9999 Then
                 Dim cat = New Category With {.ID = 9999, .Name = "User"}
                 cat.Name_English = cat.Name
                 Categories.Add(cat)

@@ -165,7 +165,7 @@ Namespace Sketches
                     ' A window-solar azimuth γz from 90 to 270 degrees is drawn with ciPEN80, and
                     ' the sub-legend labels it as natural shade. All other daylight hours use
                     ' ciPEN1. This range must stay the same as the test in the sub-legend methods.
-                    doc.CreateRectangle(True, "0", If(gamma_z_deg >= 90 AndAlso gamma_z_deg <= 270, VelmeMex.Drawings.Constants.PenColors.ciPEN80, VelmeMex.Drawings.Constants.PenColors.ciPEN1), table_Point2.TogPoint, rectW, rectH, VelmeMex.Drawings.Constants.Hatches.ciHT0, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1)
+                    doc.CreateRectangle(True, "0", If(gamma_z_deg >= 90 AndAlso gamma_z_deg <= 270, VelmeMex.Drawings.Constants.PenColors.ciPEN80, VelmeMex.Drawings.Constants.PenColors.ciPEN1), table_Point2.TogPoint, rectW, rectH, VelmeMex.Drawings.Constants.Hatches.ciHT0, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1)
 
                     'shading calculation according to theory
                     Dim UntermosMatrix As Matrix = New Matrix
@@ -184,30 +184,30 @@ Namespace Sketches
                         ' Trimming uses the mark line of the current row, so the mark has to move
                         ' down whenever the row wraps.
                         overhang.TrimRectangeByLineMarkBottomSegmentWithZeta(shadingPolygonRectMark)
-                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         If overhang_Solar IsNot Nothing Then
                             overhang_Solar.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang_Solar.ToVdPolyline(Nothing).VertexList, Color.Red, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang_Solar.ToVdPolyline(Nothing).VertexList, Color.Red, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         End If
                     End If
 
                     'draw FinLeft
                     If FinLeft IsNot Nothing Then
                         FinLeft.TransformBy(UntermosMatrix)
-                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         If FinLeft_Solar IsNot Nothing Then
                             FinLeft_Solar.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft_Solar.ToVdPolyline(Nothing).VertexList, Color.Blue, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft_Solar.ToVdPolyline(Nothing).VertexList, Color.Blue, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         End If
                     End If
 
                     'draw FinRight
                     If FinRight IsNot Nothing Then
                         FinRight.TransformBy(UntermosMatrix)
-                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         If FinRight_Solar IsNot Nothing Then
                             FinRight_Solar.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight_Solar.ToVdPolyline(Nothing).VertexList, Color.Magenta, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight_Solar.ToVdPolyline(Nothing).VertexList, Color.Magenta, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         End If
                     End If
 
@@ -215,12 +215,12 @@ Namespace Sketches
                     If louvres IsNot Nothing Then
                         For Each louv As Polyline In louvres
                             louv.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         Next
                         If louvres_Solar IsNot Nothing Then
                             For Each louv As Polyline In louvres_Solar
                                 louv.TransformBy(UntermosMatrix)
-                                doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Color.Gray, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                                doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Color.Gray, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                             Next
                         End If
                     End If
@@ -395,7 +395,7 @@ Namespace Sketches
 
                     ' Same γz range as in the daily sketch: 90 to 270 degrees gets ciPEN80 and the
                     ' natural shade label in the sub-legend.
-                    doc.CreateRectangle(True, "0", If(gamma_z_deg >= 90 AndAlso gamma_z_deg <= 270, VelmeMex.Drawings.Constants.PenColors.ciPEN80, VelmeMex.Drawings.Constants.PenColors.ciPEN1), table_Point2.TogPoint, rectW, rectH, VelmeMex.Drawings.Constants.Hatches.ciHT0, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1)
+                    doc.CreateRectangle(True, "0", If(gamma_z_deg >= 90 AndAlso gamma_z_deg <= 270, VelmeMex.Drawings.Constants.PenColors.ciPEN80, VelmeMex.Drawings.Constants.PenColors.ciPEN1), table_Point2.TogPoint, rectW, rectH, VelmeMex.Drawings.Constants.Hatches.ciHT0, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1)
 
                     'shading calculation according to theory
                     Dim UntermosMatrix As Matrix = New Matrix
@@ -407,30 +407,30 @@ Namespace Sketches
                     If overhang IsNot Nothing Then
                         overhang.TransformBy(UntermosMatrix)
                         overhang.TrimRectangeByLineMarkBottomSegmentWithZeta(shadingPolygonRectMark)
-                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         If overhang_Solar IsNot Nothing Then
                             overhang_Solar.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang_Solar.ToVdPolyline(Nothing).VertexList, Color.Red, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN0, 0, "0", overhang_Solar.ToVdPolyline(Nothing).VertexList, Color.Red, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         End If
                     End If
 
                     'draw FinLeft
                     If FinLeft IsNot Nothing Then
                         FinLeft.TransformBy(UntermosMatrix)
-                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         If FinLeft_Solar IsNot Nothing Then
                             FinLeft_Solar.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft_Solar.ToVdPolyline(Nothing).VertexList, Color.Blue, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN4, 0, "0", FinLeft_Solar.ToVdPolyline(Nothing).VertexList, Color.Blue, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         End If
                     End If
 
                     'draw FinRight
                     If FinRight IsNot Nothing Then
                         FinRight.TransformBy(UntermosMatrix)
-                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                        doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         If FinRight_Solar IsNot Nothing Then
                             FinRight_Solar.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight_Solar.ToVdPolyline(Nothing).VertexList, Color.Magenta, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN5, 0, "0", FinRight_Solar.ToVdPolyline(Nothing).VertexList, Color.Magenta, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         End If
                     End If
 
@@ -438,12 +438,12 @@ Namespace Sketches
                     If louvres IsNot Nothing Then
                         For Each louv As Polyline In louvres
                             louv.TransformBy(UntermosMatrix)
-                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                            doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         Next
                         If louvres_Solar IsNot Nothing Then
                             For Each louv As Polyline In louvres_Solar
                                 louv.TransformBy(UntermosMatrix)
-                                doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Color.Gray, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1, "")
+                                doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Color.Gray, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                             Next
                         End If
                     End If
@@ -453,7 +453,7 @@ Namespace Sketches
                     Me.AddOneMonthSubLegend(doc, txtLegend_P2_Month, solarMonth, monthDay, Solar_H, overhang_npc, FinLeft_npc, FinRight_npc, thita_deg, omega_deg, delta_deg, gamma_deg, gamma_s_deg, gamma_z_deg, alpha_deg, defaultHeight, defaultLineSpace)
 
                 Else
-                    doc.CreateRectangle(True, "0", VelmeMex.Drawings.Constants.PenColors.ciPENDarkRed, table_Point2.TogPoint, rectW, rectH, VelmeMex.Drawings.Constants.Hatches.ciHT0, 1, VelmeMex.Drawings.Constants.LineTypes.ciLT24, 1)
+                    doc.CreateRectangle(True, "0", VelmeMex.Drawings.Constants.PenColors.ciPENDarkRed, table_Point2.TogPoint, rectW, rectH, VelmeMex.Drawings.Constants.Hatches.ciHT0, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1)
                     Dim txtLegend_P2_Month As Point = table_Point2.PolarDown(5)
                     Me.AddOneMonthSubLegend(doc, txtLegend_P2_Month, solarMonth, monthDay, Solar_H, defaultHeight, defaultLineSpace)
                 End If

@@ -272,11 +272,11 @@ Namespace Sketches
                 ' reduced Angle also places the text below. Example: 370 shows as 10.0 followed by
                 ' the localised north name; "N1" uses the current culture's separator.
                 If Angle >= 360 Then Angle -= 360
-                vText.TextString = Angle.ToString("N1") & "° (" & Geometry.Coordinates.orienToStr(Geometry.Coordinates.Orientations.North, language) & ")"
+                vText.TextString = Angle.ToString("N1") & "° (" & Geometry.Coordinates.orienToStr(Geometry.Coordinates.Orientations.N, language) & ")"
 
             Else
 
-                vText.TextString = Geometry.Coordinates.orienToStr(Geometry.Coordinates.Orientations.North, language)
+                vText.TextString = Geometry.Coordinates.orienToStr(Geometry.Coordinates.Orientations.N, language)
 
             End If
 

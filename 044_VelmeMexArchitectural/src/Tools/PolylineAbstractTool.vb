@@ -665,7 +665,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
         ' An unset Color parameter falls back to red.
         If color = Nothing Then color = Drawing.Color.Red
         ' The preview is built with the closed flag set.
-        Dim pline As Vdraw.vdFigures.vdPolyline = geomPolyline.ToVdPolyline(document, color, LineWeight, Polyline.ClosedFlagArgument.True)
+        Dim pline As Vdraw.vdFigures.vdPolyline = geomPolyline.ToVdPolyline(document, color, LineWeight, Polyline.ClosedFlagArgument.Closed)
         If fillet > 0 Then pline.FilletRadius(fillet)
         ret.Add(pline)
         Return ret

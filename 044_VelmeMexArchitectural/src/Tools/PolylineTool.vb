@@ -66,8 +66,8 @@ Namespace Tools
             ' Ribbon Selection Group ----------------------------------------------------------------------------------------
             Dim g As New RibbonGroup("GroupEditPline", _Strings.LocalizedString("GroupEditPline"))
             t.Groups.Add(g)
-            g.AddTool("PlineAddVertexBtn", _Strings.LocalizedString("Tool_AddVertex"), _Strings.LocalizedString("Tooltip_AddVertex"), Tool.ToolType.Clicker, "drawings\pline-vertex_add-16.png", "drawings\pline-vertex_add-32.png", Tool.ToolSize.Large, True)
-            g.AddTool("PlineDeleteVertexBtn", _Strings.LocalizedString("Tool_DeleteVertex"), _Strings.LocalizedString("Tooltip_DeleteVertex"), Tool.ToolType.Clicker, "drawings\pline-vertex_delete-16.png", "drawings\pline-vertex_delete-32.png", Tool.ToolSize.Large, True)
+            g.AddTool("PlineAddVertexBtn", _Strings.LocalizedString("Tool_AddVertex"), _Strings.LocalizedString("Tooltip_AddVertex"), Tool.ToolType.Button, "drawings\pline-vertex_add-16.png", "drawings\pline-vertex_add-32.png", Tool.ToolSize.Large, True)
+            g.AddTool("PlineDeleteVertexBtn", _Strings.LocalizedString("Tool_DeleteVertex"), _Strings.LocalizedString("Tooltip_DeleteVertex"), Tool.ToolType.Button, "drawings\pline-vertex_delete-16.png", "drawings\pline-vertex_delete-32.png", Tool.ToolSize.Large, True)
             Return ts
         End Function
 
@@ -165,7 +165,7 @@ Namespace Tools
             proGrid.Properties("Polyline.IsClosed").Category = "Cat_Geometry"
             If sel.Count = 1 Then
                 With proGrid.Properties("Polyline.Vertexes")
-                    .EditorType = EditorTypes.Aggregate_Use_Control
+                    .EditorType = EditorTypes.ObjectList
                     .Name = _Strings.LocalizedString("pGrid_Vertex")
                     .Category = "Cat_Geometry"
                     .AddSubProperties({"X", "Y", "Bulge"})

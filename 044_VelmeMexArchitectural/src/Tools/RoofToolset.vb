@@ -82,7 +82,7 @@ Namespace Tools
 			group.AddTool(SkylightAction)
 
 			' Σχήμα ανοίγματος
-			Dim shapeCombo As New Combobox("RoofSkylightShape", Combobox.ComboboxStyle.DropDownListStyle, 100)
+			Dim shapeCombo As New Combobox("RoofSkylightShape", Combobox.ComboboxStyle.DropDownList, 100)
 			shapeCombo.Items.Add(New ComboboxItem("RoofSkylightRectangle", SimpleLocalization.L("Rectangle", "Ορθογώνιος"), ""))
 			shapeCombo.Items.Add(New ComboboxItem("RoofSkylightRound", SimpleLocalization.L("Round", "Στρογγυλός"), ""))
 			' Rectangle is the default shape, which is why the diameter box is created hidden.
@@ -100,7 +100,7 @@ Namespace Tools
 			Dim openingtypeLabel As New Label("RoofSkylightOpeningTypeLabel", SimpleLocalization.L("Opening type", "Τύπος κουφώματος"), "", "", "", Tool.ToolSize.Default, "")
 			openingtypeLabel.IsFirstInGroup = True
 			group.Tools.Add(openingtypeLabel)
-			Dim openingTypeCombo As New Combobox("RoofSkylightOpeningType", Combobox.ComboboxStyle.DropDownListStyle, 100)
+			Dim openingTypeCombo As New Combobox("RoofSkylightOpeningType", Combobox.ComboboxStyle.DropDownList, 100)
 			' Each item's key is the opening type object itself, so the combo's Value is an
 			' opening type, not a string.
 			Dim openingItems As IEnumerable(Of ComboboxItem) = From o In building.OpeningTypes Select New ComboboxItem(o, o.Description, "")

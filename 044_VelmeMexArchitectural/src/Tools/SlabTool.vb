@@ -837,11 +837,11 @@ Namespace Tools
         Friend Shared Function GetSkylightDeletionExtraChanges(command As Command) As IEnumerable(Of UndoableChange)
             ' For every deleted skylight that belongs to a slab, this adds a same-value Name
             ' change on that slab, so the slab takes part in the delete command.
-            Return command.Changes.Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.Delete).Select(Function(c) c.DataObject).OfType(Of Skylight).Select(Function(s) s.Slab).Where(Function(s) s IsNot Nothing).Select(Function(s) New UndoableChange(s, "Name", s.Name))
+            Return command.Changes.Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.DeleteObject).Select(Function(c) c.DataObject).OfType(Of Skylight).Select(Function(s) s.Slab).Where(Function(s) s IsNot Nothing).Select(Function(s) New UndoableChange(s, "Name", s.Name))
         End Function
 
         Private Shared Function GetSlabElevationChanges(command As Command) As IEnumerable(Of UndoableChange)
-            Return command.Changes.Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.Modify AndAlso TypeOf c.DataObject Is Slab AndAlso c.PropertyName = "Elevation")
+            Return command.Changes.Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue AndAlso TypeOf c.DataObject Is Slab AndAlso c.PropertyName = "Elevation")
         End Function
 
         Friend Shared Iterator Function GetSlabElevationExtraChanges(command As Command) As IEnumerable(Of UndoableChange)

@@ -125,7 +125,7 @@ Public Class SymbolTool : Implements ITool
   ''' be updated together here. The path is persisted, so the next construction of the tool reopens
   ''' this symbol without a dialog.
   ''' </summary>
-  Private Sub SetSelectedSymbol(symbolInfo As Architecture.SymbolInfo)
+  Private Sub SetSelectedSymbol(symbolInfo As Elements.SymbolInfo)
     _selectedSymbol = symbolInfo
     _building.ToolSettings.LastSelectedSymbolFile = symbolInfo.FileInfo.FullName
     ' These figures are the untransformed template drawn by ActionDraw; they are cloned per frame
@@ -163,7 +163,7 @@ Public Class SymbolTool : Implements ITool
     ' With no remembered symbol, the user is asked to pick one. The default file is used if the
     ' dialog is cancelled, and always under unit tests, where no dialog may be shown.
     If String.IsNullOrWhiteSpace(_building.ToolSettings.LastSelectedSymbolFile) Then
-      Dim frm = New Libraries.frmSelectSymbol("")
+      Dim frm = New Global.VelmeMex.Architectural.frmSelectSymbol("")
       Dim initialSymbol = New Elements.SymbolInfo(GetInitialSymbolFile())
       If Not UnitTestsUtil.InUnitTests AndAlso frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
         initialSymbol = frm.SelectedSymbol
@@ -173,7 +173,7 @@ Public Class SymbolTool : Implements ITool
       _selectedSymbolButton.Image = initialSymbol.GetThumb32
       _selectedSymbolButton.Caption = $"{initialSymbol.Name} {initialSymbol.Title}"
     Else
-      Dim initialSymbol = New Elements.SymbolInfo(New IO.FileInfo(_building.ToolSettings.LastSelectedSymbolFile))
+      Dim initialSymbol = New Elements.SymbolInfo(New System.IO.FileInfo(_building.ToolSettings.LastSelectedSymbolFile))
       SetSelectedSymbol(initialSymbol)
 
       _selectedSymbolButton.Image = initialSymbol.GetThumb32
@@ -184,8 +184,8 @@ Public Class SymbolTool : Implements ITool
 
     Dim t As NumericUpDown
     t = New NumericUpDown("SymbolScale", "", 1, 0.1, 9999, -9999, 50,
-                           hAlignment:=Windows.Forms.HorizontalAlignment.Right, decimals:=3,
-                           image:="drawings\vd_view_ucs.png")
+                           TextAlignment:=Windows.Forms.HorizontalAlignment.Right, DecimalPlaces:=3,
+                           IconSmall:="drawings\vd_view_ucs.png")
     t.Tooltip = strings.Get("Scale")
     grp.Tools.Add(t)
 
@@ -200,17 +200,17 @@ Public Class SymbolTool : Implements ITool
   ''' Falls back to the first .dwg in the first subfolder of the first folder under Symbols. An
   ''' empty level at any depth throws IndexOutOfRangeException from the array indexing.
   ''' </summary>
-  Private Function GetInitialSymbolFile() As IO.FileInfo
-    If IO.File.Exists(_building.ToolSettings.LastSelectedSymbolFile) Then
-      Return New IO.FileInfo(_building.ToolSettings.LastSelectedSymbolFile)
+  Private Function GetInitialSymbolFile() As System.IO.FileInfo
+    If System.IO.File.Exists(_building.ToolSettings.LastSelectedSymbolFile) Then
+      Return New System.IO.FileInfo(_building.ToolSettings.LastSelectedSymbolFile)
     Else
       Return SymbolsRootFolder.GetDirectories()(0).GetDirectories()(0).GetFiles("*.dwg")(0)
     End If
   End Function
 
-  Private Shared ReadOnly Property SymbolsRootFolder As IO.DirectoryInfo
+  Private Shared ReadOnly Property SymbolsRootFolder As System.IO.DirectoryInfo
     Get
-      Return New IO.DirectoryInfo(Applications.Application.Current.Folders.StartupPath("Symbols"))
+      Return New System.IO.DirectoryInfo(Applications.Application.Current.Folders.StartupPath("Symbols"))
     End Get
   End Property
 
@@ -236,7 +236,7 @@ Public Class SymbolTool : Implements ITool
 
 ShowSymbolDialog:
     RedrawDocument()
-    Dim dlg = New Libraries.frmSelectSymbol(_building.ToolSettings.LastSelectedSymbolFile)
+    Dim dlg = New Global.VelmeMex.Architectural.frmSelectSymbol(_building.ToolSettings.LastSelectedSymbolFile)
     ' A cancelled dialog leaves the current symbol and button unchanged.
     If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
 

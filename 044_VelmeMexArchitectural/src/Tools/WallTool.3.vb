@@ -227,7 +227,7 @@ Namespace Tools
             ' stays the same on screen at any zoom. For example, 10 pixels at 0.02 units per pixel
             ' is 0.2 units.
             Dim perasia As Double = _Building.DefaultValues.PointProximityThresholdPixels * document.ActiveLayOut.PixelSize
-            Dim res As IEnumerable(Of aPoint) = point.GetNearest(_SnapPoints, perasia, Point.PointOrder.ByDistance).OfType(Of aPoint)
+            Dim res As IEnumerable(Of aPoint) = point.GetNearest(_SnapPoints, perasia, Point.PointOrder.DistanceAscending).OfType(Of aPoint)
 
             ' Wall end points take priority. The column filter can only change anything when no
             ' wall end point was in range, so the order is wall ends, then column edges, then

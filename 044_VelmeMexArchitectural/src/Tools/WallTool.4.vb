@@ -115,7 +115,7 @@ Namespace Tools
                     SetCursor(CursorType.Default)
                     Dim pol As Polyline = GetPolylineFromPoint(pt)
                     If pol IsNot Nothing Then
-                        ret.Add(pol.ToVdPolyline(document, Color.Blue, VdConstLineWeight.LW_100, Polyline.ClosedFlagArgument.DoNotChange))
+                        ret.Add(pol.ToVdPolyline(document, Color.Blue, VdConstLineWeight.LW_100, Polyline.ClosedFlagArgument.LeaveAsIs))
                     Else
                         document.ToolTipText = SimpleLocalization.L("Select a polyline", "Επιλέξετε μία πολυγραμμή")
                     End If

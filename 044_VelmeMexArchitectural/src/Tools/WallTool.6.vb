@@ -239,13 +239,13 @@ Namespace Tools
                                                              ' Extra parts are processed three times, once each
                                                              ' for the From_, To_ and Undefined point types. The
                                                              ' results are added in that order.
-                                                             Return GetExtraPartChanges(Ex, PointMoved, NewLocation, Wall.Thickness, aPoint.PointType.From_)
+                                                             Return GetExtraPartChanges(Ex, PointMoved, NewLocation, Wall.Thickness, Wall.PointPolarity.From_)
                                                          End Function))
             lChanges.AddRange(Wall.ExtraParts.SelectMany(Function(Ex)
-                                                             Return GetExtraPartChanges(Ex, PointMoved, NewLocation, Wall.Thickness, aPoint.PointType.To_)
+                                                             Return GetExtraPartChanges(Ex, PointMoved, NewLocation, Wall.Thickness, Wall.PointPolarity.To_)
                                                          End Function))
             lChanges.AddRange(Wall.ExtraParts.SelectMany(Function(Ex)
-                                                             Return GetExtraPartChanges(Ex, PointMoved, NewLocation, Wall.Thickness, aPoint.PointType.Undefined)
+                                                             Return GetExtraPartChanges(Ex, PointMoved, NewLocation, Wall.Thickness, Wall.PointPolarity.Undefined)
                                                          End Function))
 
             Return lChanges

@@ -71,7 +71,7 @@ Partial Public Class WallTool : Implements ITool, IToolWithConstructionTypesGall
         ' Only the last edition branch lists U_mode_IndexName, hence the ContainsKey check.
         If Selection.Count = 1 AndAlso proGrid.Properties.ContainsKey("U_mode_IndexName") Then
             proGrid.Properties("U_mode_IndexName").ButtonImage = Utils.GetImage("Common\binoculars_16.png")
-            proGrid.Properties("U_mode_IndexName").EditorType = EditorTypes.OwnerDrawnButton
+            proGrid.Properties("U_mode_IndexName").EditorType = EditorTypes.Button
             proGrid.Properties("U_mode_IndexName").UnboundValue = wall.U_mode_IndexName
         End If
 
@@ -88,7 +88,7 @@ Partial Public Class WallTool : Implements ITool, IToolWithConstructionTypesGall
         If Selection.Count = 1 Then
             ' Inserting at 1 and 2 puts Orientation and OrientationAngle directly after Name.
             proGrid.Properties.Insert(1, New PropData("Orientation", True, "", "", "Cat_General", "", True, EditorTypes.ComboBox, False, Nothing))
-            proGrid.Properties.Insert(2, New PropData("OrientationAngle", False, "", "", "", "", True, EditorTypes.Double, False, Nothing))
+            proGrid.Properties.Insert(2, New PropData("OrientationAngle", False, "", "", "", "", True, EditorTypes.NumericUpDown, False, Nothing))
 
             proGrid.Properties("Orientation").ComboBoxStyle = ComboBoxStyle.DropDownList
             ' The combo holds orientations 0 to 15, labelled in the current language and keyed by
@@ -123,7 +123,7 @@ Partial Public Class WallTool : Implements ITool, IToolWithConstructionTypesGall
         ' GroundPercentage appears through the edition lists or the heat-properties setting, so
         ' check before configuring it.
         If proGrid.Properties.Any(Function(p As PropData) p.Path = "GroundPercentage") Then
-            proGrid.Properties("GroundPercentage").EditorType = EditorTypes.OwnerDrawnButton
+            proGrid.Properties("GroundPercentage").EditorType = EditorTypes.Button
             proGrid.Properties("GroundPercentage").ButtonImage = Utils.GetImage("Architectural\wall_ground_left_16.png")
         End If
 

@@ -47,7 +47,7 @@ Partial Public Class WallTool
         ' Each change is visited once, so the Add calls below never hit a duplicate key.
         Dim lFinalChanges As New Dictionary(Of UndoableChange, List(Of UndoableChange))
         For Each change As UndoableChange In c.Changes
-            If TypeOf change.DataObject Is Wall AndAlso change.ChangeType = UndoableChange.ChangeTypes.Modification Then
+            If TypeOf change.DataObject Is Wall AndAlso change.ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue Then
                 Dim lWall = DirectCast(change.DataObject, Wall)
                 Select Case change.PropertyName.ToLowerInvariant
                     ' "frompoint" and "topoint" set the description but match no inner case, so

@@ -731,7 +731,7 @@ Namespace Tools
                 ' guards. U_mode_IndexName is always present for a single selection.
                 If proGrid.Properties.ContainsKey("LocalShadingName") Then
                     proGrid.Properties("LocalShadingName").ButtonImage = VelmeMex.Imaging.Utils.GetImage("Common\binoculars_16.png")
-                    proGrid.Properties("LocalShadingName").EditorType = EditorTypes.StringWithButton
+                    proGrid.Properties("LocalShadingName").EditorType = EditorTypes.Button
                     proGrid.Properties("LocalShadingName").UnboundValue = Window.LocalShadingName
                 End If
 
@@ -746,7 +746,7 @@ Namespace Tools
                 End If
 
                 proGrid.Properties("U_mode_IndexName").ButtonImage = VelmeMex.Imaging.Utils.GetImage("Common\binoculars_16.png")
-                proGrid.Properties("U_mode_IndexName").EditorType = EditorTypes.StringWithButton
+                proGrid.Properties("U_mode_IndexName").EditorType = EditorTypes.Button
                 proGrid.Properties("U_mode_IndexName").UnboundValue = Window.U_mode_IndexName
             End If
 

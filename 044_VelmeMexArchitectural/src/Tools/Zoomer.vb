@@ -113,7 +113,7 @@ Public Class Zoomer
 				' The help dialog shows on every pan activation until the user ticks the box. The
 				' choice is saved immediately.
 				If Applications.Application.Current.Settings.MessageSettings.Show2DPanMessage Then
-					Dim ddd As New Applications.WindowsForms.frmDialogWithCheck(_Strings.LocalizedString("Pan"), _Strings.LocalizedString("PanHelp"), Applications.WindowsForms.frmDialogWithCheck.Icons.Information)
+					Dim ddd As New Applications.WindowsForms.frmDialogWithCheck(_Strings.LocalizedString("Pan"), _Strings.LocalizedString("PanHelp"), Applications.WindowsForms.frmDialogWithCheck.Icons.Info)
 					ddd.ShowDialog()
 					Applications.Application.Current.Settings.MessageSettings.Show2DPanMessage = Not ddd.DontShowAgainChecked
 					Applications.Application.Current.Settings.Save()

@@ -259,7 +259,7 @@ Partial Public NotInheritable Class Editor2D
 
     Private Sub ShowTextInForm(text As String)
         Dim f = New Form
-        Dim tb = New TextBox
+        Dim tb = New System.Windows.Forms.TextBox
         f.Controls.Add(tb)
         tb.Dock = DockStyle.Fill
         tb.Multiline = True

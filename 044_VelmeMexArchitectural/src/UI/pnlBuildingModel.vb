@@ -37,6 +37,8 @@ Imports VectorDraw.Professional.vdCollections.vdEntities
 Imports VelmeMex.Applications.WindowsForms
 Imports VelmeMex.Debugging
 Imports Point = VelmeMex.Geometry.Point
+Imports IPanelWithVdraw = VelmeMex.Architectural.Tests.IPanelWithVdraw
+Imports Abbreviations = VelmeMex.Tests.Abbreviations
 
 Namespace UI
 ''' <summary>

@@ -1149,6 +1149,9 @@ Public Class CommonSketches
         Faces
         HatchedPolylines
         EmptyPolylines
+        ''' <summary>Other names: sloping caps are drawn as faces, both kinds as hatched polylines.</summary>
+        Sloping = Faces
+        Both = HatchedPolylines
     End Enum
 
     Public Shared Function GetTruncatedConeFigures(doc As vdDocument, diameter1 As Double, diameter2 As Double, height As Double, Color As System.Drawing.Color, resolution As Integer, m As Matrix) As List(Of vdFigure)

@@ -187,8 +187,6 @@ Public Class Constants
     Type25_FLOWSYMBOLS
     Type26_PLINE
     TypeUnknown
-    ''' <summary>The engine's line type index 24: continuous (SOLID).</summary>
-    ciLT24 = SOLID
   End Enum
 
 

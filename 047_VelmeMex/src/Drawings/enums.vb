@@ -7,6 +7,8 @@ Public Enum ViewTypes
     ThreeD = 3
     View2D = TwoD
     View3D = ThreeD
+    ModelView = ThreeD
+    Floor = TwoD
 End Enum
 Public Enum ViewTypes3D
     Wireframe = 1
@@ -21,5 +23,23 @@ Public Enum ViewTypes3D
     TopView = Top
     SurfacesOnly = Surfaces
     Opaque = Hide
+    ''' <summary>Edges only, as lines: the same as Wireframe.</summary>
+    VectorEdges = Wireframe
+    ''' <summary>No view type chosen.</summary>
+    Unknown = 0
+    Hidden = Hide
+    Shaded = Render
+    Flat = FlatArch
+    Plot = Wireframe
+    Plan3D = Top
+    Axonometric3D = Render
+    ''' <summary>Seen in perspective from an eye point.</summary>
+    Perspective = 9
+    ''' <summary>Parallel projection at equal angles to the three axes.</summary>
+    Isometric = 10
+    ''' <summary>Solid faces, coloured.</summary>
+    Solid = 11
+    ''' <summary>Shaded surfaces with shadows cast on them.</summary>
+    Shades = 12
 End Enum
 End Namespace

@@ -232,12 +232,12 @@ Public Class PinakasDimensions
         End Set
     End Property
 
-    Private _PrintSettings As New Settings
-    Public Property PrintSettings As Settings
+    Private _PrintSettings As New Drawings.Printing.Settings
+    Public Property PrintSettings As Drawings.Printing.Settings
         Get
             Return _PrintSettings
         End Get
-        Set(value As Settings)
+        Set(value As Drawings.Printing.Settings)
             _PrintSettings = value
         End Set
     End Property

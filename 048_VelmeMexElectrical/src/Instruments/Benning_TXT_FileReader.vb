@@ -104,10 +104,10 @@ Namespace Instruments
                 'voltage;[V] Y3:x 
                 'voltage;[Hz] Y3:x
                 mb.GroupType = Elements.Measurement.Types.Voltage
-                mb.Measurements.Add(New Electrical.Measurement("Ul-n", GetValue(s, "Uln:", "V"), "V"))
-                mb.Measurements.Add(New Electrical.Measurement("Ul-pe", GetValue(s, "Ulpe:", "V"), "V"))
-                mb.Measurements.Add(New Electrical.Measurement("Un-pe", GetValue(s, "Unpe:", "V"), "V"))
-                mb.Measurements.Add(New Electrical.Measurement("f", GetValue(s, "f:", "Hz"), "Hz"))
+                mb.Measurements.Add(New Instruments.Measurement("Ul-n", GetValue(s, "Uln:", "V"), "V"))
+                mb.Measurements.Add(New Instruments.Measurement("Ul-pe", GetValue(s, "Ulpe:", "V"), "V"))
+                mb.Measurements.Add(New Instruments.Measurement("Un-pe", GetValue(s, "Unpe:", "V"), "V"))
+                mb.Measurements.Add(New Instruments.Measurement("f", GetValue(s, "f:", "Hz"), "Hz"))
             Else
                 If s.ToUpper.Contains("R KLEIN") Then            ' Continuity
                     'OBJEKT1
@@ -129,9 +129,9 @@ Namespace Instruments
                     ' L;[mA] R:x
                     ' [Ohm] R:x
                     mb.GroupType = Elements.Measurement.Types.Continuity
-                    mb.Measurements.Add(New Electrical.Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
                     ' Im is always 200 with no unit; it is not read from the file.
-                    mb.Measurements.Add(New Electrical.Measurement("Im", 200, ""))
+                    mb.Measurements.Add(New Instruments.Measurement("Im", 200, ""))
 
                 ElseIf s.ToUpper.Contains("R ISO") Then                 ' Insulation resistance
                     'L;[MΩ] R:
@@ -144,10 +144,10 @@ Namespace Instruments
                     ' [s] tt:
                     ' Um:
                     mb.GroupType = Elements.Measurement.Types.Riso
-                    mb.Measurements.Add(New Electrical.Measurement("R", GetValue(s, "R:", "MOhm"), "MOhm"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, "R:", "MOhm"), "MOhm"))
                     ' The test time is always 5 s; it is not read from the file.
-                    mb.Measurements.Add(New Electrical.Measurement("tt", 5, "s"))
-                    mb.Measurements.Add(New Electrical.Measurement("Ut", GetValue(s, "Um:", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("tt", 5, "s"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ut", GetValue(s, "Um:", "V"), "V"))
 
                 ElseIf s.ToUpper.Contains("Z LEIT") Then      ' L-PE/PEN Looop impedance
                     'L-PE;[Ω] Z:
@@ -158,8 +158,8 @@ Namespace Instruments
                     ' L-PE;[Ω] Z:
 
                     mb.GroupType = Elements.Measurement.Types.ZLoop
-                    mb.Measurements.Add(New Electrical.Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
-                    mb.Measurements.Add(New Electrical.Measurement("Ik", GetValue(s, "Isc:", "A"), "A"))
+                    mb.Measurements.Add(New Instruments.Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ik", GetValue(s, "Isc:", "A"), "A"))
                 ElseIf s.ToUpper.Contains("Z SCH.") Then
                     'L-PE;[Ω] Z:
                     '   Isc:
@@ -170,8 +170,8 @@ Namespace Instruments
 
                     mb.GroupType = Elements.Measurement.Types.ZLINE
 
-                    mb.Measurements.Add(New Electrical.Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
-                    mb.Measurements.Add(New Electrical.Measurement("Ik", GetValue(s, "Isc:", "A"), "A"))
+                    mb.Measurements.Add(New Instruments.Measurement("Z", GetValue(s, "Z:", "Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ik", GetValue(s, "Isc:", "A"), "A"))
                 ElseIf s.ToUpper.Contains("RCD I SCHRITT") Then
                     'RCD I Schritt          ;;
                     '__________            ;;
@@ -186,11 +186,11 @@ Namespace Instruments
                     '                        Uc: ;116 V
 
                     mb.GroupType = Elements.Measurement.Types.RCD_trip_current
-                    mb.Measurements.Add(New Electrical.Measurement("I", GetValue(s, "I:", "mA"), "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("tI", GetValue(s, "tI:", "ms"), "ms"))
+                    mb.Measurements.Add(New Instruments.Measurement("I", GetValue(s, "I:", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("tI", GetValue(s, "tI:", "ms"), "ms"))
                     ' Stored as "Uci"; SanitizeSymbols renames this symbol afterwards.
-                    mb.Measurements.Add(New Electrical.Measurement("Uci", GetValue(s, "Uci:", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("Uci", GetValue(s, "Uci:", "V"), "V"))
                 ElseIf s.ToUpper.Contains("RCDT") Then
                     'RCDt                   RCD VA:
                     '________                RCD t/A:
@@ -206,15 +206,15 @@ Namespace Instruments
                     '                        Uc: ;34.0 V
                     mb.GroupType = Elements.Measurement.Types.RCD_trip_time
                     Dim Idn As Double = GetValue(s, "Idn:", "mA")
-                    mb.Measurements.Add(New Electrical.Measurement("Idn", Idn, "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("Idn", Idn, "mA"))
                     ' The multiplier text runs from "MUL.:" to the end of that line.
                     Dim Mulitpl As Double = GetMultiplier(GetBetween(s, "MUL.:", vbCrLf, False))
                     ' Example: a multiplier of "1/2" and an Idn of 30 mA give Id = 0.5 × 30 = 15
                     ' mA. An empty multiplier gives 0, so Id is then 0.
                     Dim Id As Double = Mulitpl * Idn
-                    mb.Measurements.Add(New Electrical.Measurement("Id", Id, "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("T", GetValue(s, "t:", "ms"), "ms"))
-                    mb.Measurements.Add(New Electrical.Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("Id", Id, "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("T", GetValue(s, "t:", "ms"), "ms"))
+                    mb.Measurements.Add(New Instruments.Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
                 ElseIf s.ToUpper.Contains("RCD: UC") Then
                     'RCD: Uc
                     'L-PE; [mA] Iskr:
@@ -240,8 +240,8 @@ Namespace Instruments
                     'MESS
                     'Uc:
                     mb.GroupType = Elements.Measurement.Types.ZLINE
-                    mb.Measurements.Add(New Electrical.Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
                 ElseIf s.ToUpper.Contains("RCD AUTO") Then
                     'RCD AUTO               Uc:;
                     '                        RCD VA:
@@ -258,18 +258,18 @@ Namespace Instruments
                     '                        IStepA 180°:
                     '                        Uc: ;[V] Uc:
                     mb.GroupType = Elements.Measurement.Types.RCD_AUTO  ' RCD Test
-                    mb.Measurements.Add(New Electrical.Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
                     ' Only the 0° readings are taken; the 180° lines of the record are not read.
-                    mb.Measurements.Add(New Electrical.Measurement("Id", GetValue(s, "IStepA 0°:", "mA"), "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("Ut", GetValue(s, "Uc:", "V"), "V"))
-                    mb.Measurements.Add(New Electrical.Measurement("T", GetValue(s, "tA x 1 0°:", "ms"), "ms"))
+                    mb.Measurements.Add(New Instruments.Measurement("Id", GetValue(s, "IStepA 0°:", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ut", GetValue(s, "Uc:", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("T", GetValue(s, "tA x 1 0°:", "ms"), "ms"))
                 ElseIf s.ToUpper.Contains("ERDE") Then    ' Earth resistance
                     'ERDE
                     ' [Ω] R:
                     '[A] probe:
                     '[V] Upr:
                     mb.GroupType = Elements.Measurement.Types.EARTH
-                    mb.Measurements.Add(New Electrical.Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
                 Else
                     Return Nothing
                 End If

@@ -119,8 +119,8 @@ Namespace Instruments
                     Dim Rins As Double = GetValue(s, "L; ; ;" & sBet & ";", "MOhm;")
                     Dim Utest As Double = GetValue(s, "Test voltage;", " V")
                     mb.GroupType = Electrical.Elements.Measurement.Types.Riso
-                    mb.Measurements.Add(New Electrical.Measurement("R", Rins, "MOhm"))
-                    mb.Measurements.Add(New Electrical.Measurement("Ut", Utest, "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", Rins, "MOhm"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ut", Utest, "V"))
                 Case s.ToUpper.Contains("INSULATION;L-PE;")     '  Insulation resistance Riso L'
                     'Insulation;L-PE; ; ;<2,083;MOhm;<;;;;; 2,500; ; ; ;V;
                     'COMMENT;
@@ -132,8 +132,8 @@ Namespace Instruments
                     Dim Rins As Double = GetValue(s, "L-PE; ; ;" & sBet & ";", "MOhm;")
                     Dim Utest As Double = GetValue(s, "Test voltage;", " V")
                     mb.GroupType = Electrical.Elements.Measurement.Types.Riso
-                    mb.Measurements.Add(New Electrical.Measurement("R", Rins, "MOhm"))
-                    mb.Measurements.Add(New Electrical.Measurement("Ut", Utest, "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", Rins, "MOhm"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ut", Utest, "V"))
                 Case s.ToUpper.Contains("INSULATION;N-PE;")     '  Insulation resistance Riso N'
                     'Insulation;N-PE; ; ;<2,083;MOhm;<;;;;; 2,500; ; ; ;V;
                     'COMMENT;
@@ -145,8 +145,8 @@ Namespace Instruments
                     Dim Rins As Double = GetValue(s, "N-PE; ; ;" & sBet & ";", "MOhm;")
                     Dim Utest As Double = GetValue(s, "Test voltage;", " V")
                     mb.GroupType = Electrical.Elements.Measurement.Types.Riso
-                    mb.Measurements.Add(New Electrical.Measurement("R", Rins, "MOhm"))
-                    mb.Measurements.Add(New Electrical.Measurement("Ut", Utest, "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", Rins, "MOhm"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ut", Utest, "V"))
                 Case s.ToUpper.Contains("VOLTAGE;L-N;")
                     'Voltage;L-N; ; ; ;218,1;V;Pass;
                     'Voltage;L-N; ; ; ; ;V;;
@@ -154,8 +154,8 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS LOW;230,0;V;LIMITS HIGH;265,0;V;LIMITS LOW;47,5;Hz;LIMITS HIGH;51,5;Hz;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;
                     mb.GroupType = Electrical.Elements.Measurement.Types.Voltage
-                    mb.Measurements.Add(New Electrical.Measurement("Ul-n", GetValue(s, "Voltage;L-N; ; ; ;", "V"), "V"))
-                    mb.Measurements.Add(New Electrical.Measurement("f", GetValue(s, "Frequency;", "Hz"), "Hz"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ul-n", GetValue(s, "Voltage;L-N; ; ; ;", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("f", GetValue(s, "Frequency;", "Hz"), "Hz"))
                 Case s.ToUpper.Contains("RCD TIME;")
                     'RCD time;11,2;ms;Pass;
                     'RCD time;x 1;°; ; ; ; ;;
@@ -164,9 +164,9 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS RANGE;1;mA;480;mA;LIMITS RCD range;6,00;mA;650,00;mA;LIMITS LOW;230,0;V;LIMITS HIGH;265,0;V;LIMITS LOW;47,5;Hz;LIMITS HIGH;51,5;Hz;
                     mb.GroupType = Electrical.Elements.Measurement.Types.RCD_trip_time
-                    mb.Measurements.Add(New Electrical.Measurement("Id", GetValue(s, "RCD time;", "mA"), "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("T", GetValue(s, "°;", "ms"), "ms"))
-                    mb.Measurements.Add(New Electrical.Measurement("Uc", GetValue(s, "Fault Voltage;", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("Id", GetValue(s, "RCD time;", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("T", GetValue(s, "°;", "ms"), "ms"))
+                    mb.Measurements.Add(New Instruments.Measurement("Uc", GetValue(s, "Fault Voltage;", "V"), "V"))
                 Case s.ToUpper.Contains("RCD TRIP CURRENT;")
                     'RCD time;11,2;ms;Pass;
                     'RCD time;x 1;°; ; ; ; ;;
@@ -175,9 +175,9 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS RANGE;1;mA;480;mA;LIMITS RCD range;6,00;mA;650,00;mA;LIMITS LOW;230,0;V;LIMITS HIGH;265,0;V;LIMITS LOW;47,5;Hz;LIMITS HIGH;51,5;Hz;
                     mb.GroupType = Electrical.Elements.Measurement.Types.RCD_trip_current
-                    mb.Measurements.Add(New Electrical.Measurement("I", GetValue(s, "RCD trip current;", "mA"), "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("Idn", GetValue(s, "°;", "mA"), "mA"))
-                    mb.Measurements.Add(New Electrical.Measurement("Uci", GetValue(s, "Fault Voltage;", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("I", GetValue(s, "RCD trip current;", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("Idn", GetValue(s, "°;", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("Uci", GetValue(s, "Fault Voltage;", "V"), "V"))
                 Case s.ToUpper.Contains("PHASE SEQUENCE;")
                     'Phase Sequence; ; ; ; ; ;1 (clockwise);
                     'COMMENT;
@@ -189,7 +189,7 @@ Namespace Instruments
                     ' the current culture.
                     Dim sVal As String = GetBetween(s, "Sequence; ; ; ; ;", ";", False).Trim
                     If Double.TryParse(sVal, dValPh) Then
-                        mb.Measurements.Add(New Electrical.Measurement("", dValPh, ""))
+                        mb.Measurements.Add(New Instruments.Measurement("", dValPh, ""))
                     End If
 
                 Case s.ToUpper.Contains("CONTINUITY;")
@@ -197,7 +197,7 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS <;0,5;Ohm;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;
                     mb.GroupType = Electrical.Elements.Measurement.Types.Continuity
-                    mb.Measurements.Add(New Electrical.Measurement("R", GetValue(s, "x1; ; ;", "Ohm"), "Ohm"))     ' Ω
+                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, "x1; ; ;", "Ohm"), "Ohm"))     ' Ω
                 Case s.ToUpper.Contains("LOOP IMPEDANCE;L-PE;") AndAlso s.ToUpper.Contains(";EARTH;")
                     'Loop Impedance;L-PE; ; ;0,72;Ohm;Fail;Earth; ;-38,5;Ohm;Pass;COMMENT; ;
                     'Loop Impedance;L-PE; ; ;0,037;Ohm;Pass;PEFC; ;855,00;Ohm;;COMMENT; ;
@@ -209,10 +209,10 @@ Namespace Instruments
                     'OVERRIDE result;Pass;output;8,00,Loop Impedance;L-PE;Ohm;
                     '<OVERRIDES_END VERSION;1>
                     mb.GroupType = Electrical.Elements.Measurement.Types.ZLoop
-                    mb.Measurements.Add(New Electrical.Measurement("R", GetValue(s, ";Earth; ;", " Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, ";Earth; ;", " Ohm"), "Ohm"))
                 Case s.ToUpper.Contains("LOOP IMPEDANCE;L-PE;") AndAlso s.ToUpper.Contains(";PEFC;")
                     mb.GroupType = Electrical.Elements.Measurement.Types.ZLINE
-                    mb.Measurements.Add(New Electrical.Measurement("R", GetValue(s, ";PEFC; ;", " Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, ";PEFC; ;", " Ohm"), "Ohm"))
 
                 Case Else
                     Return Nothing

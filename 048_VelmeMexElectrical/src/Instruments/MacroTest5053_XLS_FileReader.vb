@@ -90,7 +90,7 @@ Namespace Instruments
                 If listMeasures.Count = 3 Then
                     ' CDbl uses the current culture; a non-numeric value throws and the whole file
                     ' fails.
-                    grp.Measurements.Add(New Electrical.Measurement(listMeasures(0), CDbl(listMeasures(1)), listMeasures(2)))
+                    grp.Measurements.Add(New Instruments.Measurement(listMeasures(0), CDbl(listMeasures(1)), listMeasures(2)))
                     listMeasures.Clear()
                 End If
             Next

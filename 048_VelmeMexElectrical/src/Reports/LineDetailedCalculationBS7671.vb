@@ -70,8 +70,8 @@ Namespace Reports
         End Sub
 
         Public Sub InitializeHeaderFooter()
-            Dim p As String = SimpleLocalization.L("Page", "Σελίδα")
-            Dim ofp As String = SimpleLocalization.L("of", "από")
+            Dim p As String = VelmeMex.Applications.SimpleLocalization.L("Page", "Σελίδα")
+            Dim ofp As String = VelmeMex.Applications.SimpleLocalization.L("of", "από")
             MyBase.InitializeHeaderFooterForProjectReport(_doc, New Documents.Image(Me._RS.LogoForHeader), Me._RS.Footer, Me._RS.DateToString, Me._project.FullName, p, ofp)
 
         End Sub

@@ -18,7 +18,7 @@ Namespace Reports
 
         Private _doc As Document
         Private _strings As LocalizedStrings
-        Private _RS As Settings
+        Private _RS As VelmeMex.Reports.Settings
         Private _project As ElectricalProject
         ''' <summary>
         ''' The constructor replaces this list with the caller's list, so SetPinakesSelection

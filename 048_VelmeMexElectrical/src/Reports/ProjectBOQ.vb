@@ -13,7 +13,7 @@ Namespace Reports
 
 		Private _doc As Document
 		Private _strings As LocalizedStrings
-		Private _RS As Settings
+		Private _RS As VelmeMex.Reports.Settings
 		Private _project As ElectricalProject
 		''' <summary>
 		''' Constructor.
@@ -67,7 +67,7 @@ Namespace Reports
 				.AddCell(_strings("Quantity")) ' Quantity
 				' With no manufacturer selected, the column still exists with an empty caption, so
 				' every row keeps five cells.
-				.AddCell(If(_project.ElectricalSettings.MaterialsManufacturer = ProductManufacturer.NotSelected, "", $"{_strings("ProductNo")} {_project.ElectricalSettings.MaterialsManufacturer}"))
+				.AddCell(If(_project.ElectricalSettings.MaterialsManufacturer = Libraries.Material.Manufacturers.Neutral, "", $"{_strings("ProductNo")} {_project.ElectricalSettings.MaterialsManufacturer}"))
 
 				' Clearing the colour confines the header shading to the first row. Alignment
 				' stays centered for the body cells unless a cell overrides it.
@@ -83,7 +83,7 @@ Namespace Reports
 					.AddCell(i.QuantityWithUnit)
 					' This uses the same condition as the header, so product numbers only show
 					' under a named manufacturer.
-					.AddCell(If(_project.ElectricalSettings.MaterialsManufacturer = ProductManufacturer.NotSelected, "", i.ManufacturerProductNo))
+					.AddCell(If(_project.ElectricalSettings.MaterialsManufacturer = Libraries.Material.Manufacturers.Neutral, "", i.ManufacturerProductNo))
 				Next
 
 			End With

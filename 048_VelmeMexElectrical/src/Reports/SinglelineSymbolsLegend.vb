@@ -19,7 +19,7 @@ Namespace Reports
         Private _Project As ElectricalProject
         Private _Strings As LocalizedStrings
         Private _Doc As Document
-        Private _RS As Settings
+        Private _RS As VelmeMex.Reports.Settings
 
         Private _sketcher As Electrical.Sketches.Singleline
 

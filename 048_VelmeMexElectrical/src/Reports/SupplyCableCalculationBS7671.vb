@@ -20,7 +20,7 @@ Public Class SupplyCableCalculationBS7671
     ''' The resource file is picked by the application language when the report object is created.
     ''' </summary>
     Private ReadOnly _strings As LocalizedStrings = New LocalizedStrings($"ElectricalDesign\rptSupplyCableCalculation_{Applications.Application.Current.Language}")
-    Private ReadOnly _RS As Settings
+    Private ReadOnly _RS As VelmeMex.Reports.Settings
     Private ReadOnly _project As ElectricalProject
     Private _listPinakes As ExtendedList(Of Pinakas)
 

@@ -23,7 +23,7 @@ Namespace Reports
         ''' later language change is not picked up by this instance.
         ''' </summary>
         Private _Strings As LocalizedStrings = New LocalizedStrings($"ElectricalDesign\rptSupplyCableCalculation_{Applications.Application.Current.Language}")
-        Private _RS As Settings
+        Private _RS As VelmeMex.Reports.Settings
         Private _Project As ElectricalProject
         Private _listPinakes As ExtendedList(Of Pinakas)
 

@@ -16,7 +16,7 @@ Namespace Reports
 
         Private _doc As Document
         Private _strings As LocalizedStrings
-        Private _RS As Settings
+        Private _RS As VelmeMex.Reports.Settings
         Private _project As ElectricalProject
 
         Public Event FillStatusChanged(ByVal msg As String, ByVal Total As Integer, ByVal completed As Integer) Implements IDeferredProduction.FillStatusChanged

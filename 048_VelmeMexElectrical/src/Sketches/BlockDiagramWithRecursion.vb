@@ -797,7 +797,7 @@ Public Class BlockDiagramWithRecursion
 
         Dim up As gPoint = UpperPoint.TogPoint
         If BusBarMaterial IsNot Nothing Then
-            Dim bbs As SingleLineSketch = GetMaterialSketch(BusBarMaterial, up, up, 1, 10)
+            Dim bbs As Singleline.SingleLineSketch = GetMaterialSketch(BusBarMaterial, up, up, 1, 10)
             fg.AddSubGroup(bbs)
             fg.AddFigure(Document.CreateCircle(True, PenColors.Yellow, 0, "", up, ConnectionCircleRadious, True))
             ' The next symbol starts below the busbar device, at its symbol height, where the sub
@@ -807,7 +807,7 @@ Public Class BlockDiagramWithRecursion
         End If
 
         If Material IsNot Nothing Then
-            Dim incomerSketch As SingleLineSketch = GetMaterialSketch(Material, up, up, 1, 10)
+            Dim incomerSketch As Singleline.SingleLineSketch = GetMaterialSketch(Material, up, up, 1, 10)
             fg.AddSubGroup(incomerSketch)
 
             If AddUpperConnectionDot Then
@@ -826,9 +826,9 @@ Public Class BlockDiagramWithRecursion
     ''' ACB overcurrent devices also get a settings block at the same point, labelled with I1, I2,
     ''' I3, t1 and t2.
     ''' </summary>
-    Private Function GetMaterialSketch(ByVal m As Elements.SwitchgearMaterial, ByVal pt As gPoint, p0 As gPoint, Optional NoOfSimilar As Integer = 1, Optional DistanceBetween As Integer = 10) As SingleLineSketch
+    Private Function GetMaterialSketch(ByVal m As Elements.SwitchgearMaterial, ByVal pt As gPoint, p0 As gPoint, Optional NoOfSimilar As Integer = 1, Optional DistanceBetween As Integer = 10) As Singleline.SingleLineSketch
         Dim incomer As Boolean = m.ItemWithMaterials Is m.ItemWithMaterials.Pinakas.IncomerCircuit
-        Dim sketch As SingleLineSketch = New SingleLineSketch(m)
+        Dim sketch As Singleline.SingleLineSketch = New Singleline.SingleLineSketch(m)
         Document.AddGroup(sketch)
         Dim ins As vdInsert = GetSwitchgearMaterialvdInsert(sketch, pt, "")
 
@@ -857,7 +857,7 @@ Public Class BlockDiagramWithRecursion
 
     End Function
 
-    Private Function GetSwitchgearMaterialvdInsert(ByVal sketch As SingleLineSketch, InsPoint As gPoint, Optional NewItemNo As String = "") As vdInsert
+    Private Function GetSwitchgearMaterialvdInsert(ByVal sketch As Singleline.SingleLineSketch, InsPoint As gPoint, Optional NewItemNo As String = "") As vdInsert
         Dim m As Elements.SwitchgearMaterial = sketch.Element
         Dim bl As vdBlock = Nothing
 

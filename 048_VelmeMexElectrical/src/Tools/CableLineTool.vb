@@ -371,7 +371,7 @@ Class CableLineTool
         Dim Styles As New Combobox(Key:="CableLineStyle", Style:=Combobox.ComboboxStyle.DropDownList, DropDownWidth:=110)
         Styles.ButtonGroup = "g2"
 
-        For Each item In LineTypesImages(New String() {"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
+        For Each item In Drawings.General.LineTypesImages(New String() {"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
             Styles.Items.Add(New ComboboxItem(item.Key, item.Key, item.Value))
         Next
         Styles.Value = _Project.ToolSettings.CableLineType
@@ -2038,7 +2038,7 @@ Class CableLineTool
         With pg.Properties("LineType")
             .ComboBoxStyle = ComboBoxStyle.DropDownList
             .ComboBoxItems.Clear()
-            For Each item In LineTypesImages(New String() {"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
+            For Each item In Drawings.General.LineTypesImages(New String() {"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
                 .ComboBoxItems.Add(New VelmeMex.WindowsForms.XComboItem(item.Key, item.Key, item.Value))
             Next
         End With

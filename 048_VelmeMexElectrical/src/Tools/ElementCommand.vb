@@ -80,6 +80,34 @@ Public Class ElementCommand
         Me.RecalculatePinakas = RecalculatePinakas
     End Sub
 
+    ''' <summary>
+    ''' The form the cable dialogs use: the node active before and after, the element active
+    ''' before (ActiveBusbarElement) and after, the distribution nodes whose tree must be rebuilt
+    ''' (Nothing for none, which leaves ReloadPanels False) and whether the user is asked before
+    ''' the step runs.
+    ''' </summary>
+    Public Sub New(ByVal Changes As List(Of VelmeMex.Undo.UndoableChange), ByVal Description As String,
+                   ExecuteBeforeNode As VelmeMex.Electrical.Elements.Base,
+                   executeAfterNode As VelmeMex.Electrical.Elements.Base,
+                   executeAfterBusbarElement As VelmeMex.Electrical.Elements.BusbarElement,
+                   LoadDistributionNodes As List(Of VelmeMex.Electrical.Elements.DistributionNode),
+                   ActiveBusbarElement As VelmeMex.Electrical.Elements.BusbarElement,
+                   AskUser As Boolean)
+        MyBase.New(Changes, Description)
+        Me.ActiveNodeBeforeExecution = ExecuteBeforeNode
+        Me.ActiveNodeAfterExecution = executeAfterNode
+        Me.ActiveBusbarElementBeforeExecution = ActiveBusbarElement
+        Me.ActiveBusbarElementAfterExecution = executeAfterBusbarElement
+        Me.DistributionNodesToLoad = LoadDistributionNodes
+        Me.ReloadPanels = LoadDistributionNodes IsNot Nothing AndAlso LoadDistributionNodes.Count > 0
+        Me.AskUser = AskUser
+    End Sub
+
+    ''' <summary>The distribution nodes whose tree entries the step rebuilds; Nothing for none.</summary>
+    Public Property DistributionNodesToLoad As List(Of VelmeMex.Electrical.Elements.DistributionNode)
+    ''' <summary>True when the user confirms the step before it runs.</summary>
+    Public Property AskUser As Boolean = False
+
 
 End Class
 

@@ -54,7 +54,7 @@ Namespace UI
                 For Each m As Material In cat.GetMaterials
                     If m.IsDummy AndAlso Not includeDummy Then Continue For
                     If applicationField <> Material.ApplicationsField.Undefined AndAlso m.ApplicationField <> applicationField Then Continue For
-                    If favoritesOnly AndAlso library.Type <> LibraryType.VelmeMex AndAlso Not library.IsMaterialFavorite(m) Then Continue For
+                    If favoritesOnly AndAlso library.Type <> VelmeMex.Libraries.LibraryType.VelmeMex AndAlso Not library.IsMaterialFavorite(m) Then Continue For
                     Dim n As New TreeNode(m.ToString) With {.Tag = m}
                     catNode.Nodes.Add(n)
                     If m Is current Then selectNode = n

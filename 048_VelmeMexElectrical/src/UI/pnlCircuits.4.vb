@@ -176,11 +176,11 @@ Namespace UI
     Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
       ' Printing is only available in the Electra application. CanProducePDF follows the same
       ' rule.
-      Return (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.Application.Ids.Electra)
+      Return (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign)
     End Function
 
     Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
-      Return (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.Application.Ids.Electra)
+      Return (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign)
     End Function
 
 

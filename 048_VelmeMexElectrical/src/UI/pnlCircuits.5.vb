@@ -69,7 +69,7 @@ Namespace UI
                     Dim filename As String = RemoveBadCharactersFromFileName($"{ActiveProject.Code} {ActivePinakas.ShortName} {doc.Title}") + ".pdf"
                     Dim savepath As String
                     If cmd.ToLowerInvariant = "distribution-pdf" Then
-                        savepath = Dialogs.SaveFileAs(,
+                        savepath = Dialogs.SaveFileAs(Nothing,
                                                       ActiveProject.PriorityExportFolder,
                                                       filename,
                                                       "PDF Files (*.pdf)|*.pdf")
@@ -708,7 +708,7 @@ Namespace UI
                     ' The name carries only the active circuit's number, even when the report
                     ' covers several circuits, so an active circuit is required.
                     Dim filename As String = RemoveBadCharactersFromFileName($"{ActiveProject.Code} - {ActivePinakas.ShortName} - {Me("Circuit")}-{ActiveCircuit.SingleLineNo}-{doc.Title}")
-                    Dim savepath As String = Dialogs.SaveFileAs(,
+                    Dim savepath As String = Dialogs.SaveFileAs(Nothing,
                                                       ActiveProject.PriorityExportFolder,
                                                       filename,
                                                       "PDF Files (*.pdf)|*.pdf")

@@ -222,7 +222,7 @@ Namespace UI
                 ' same tools.
                 If _toolSet Is Nothing Then
                     _toolSet = New Toolset
-                    _toolSet.Ribbon.AddTabs(New RibbonTab("TabElectricalDistribution"))
+                    _toolSet.Ribbon.AddTabs(New RibbonTab("TabElectricalDistribution", ""))
                     Dim lBusBarstoolGroup As New RibbonGroup("BusBars", Me("BusBars"))
                     lBusBarstoolGroup.AddTool(New Button("InsertBusBar", "", Me("ToolTipInsertBusBar"), "electrical/BusBars_Sub_Add.png", "electrical/BusBars_Sub_Add32.png", Tool.ToolSize.Normal))
                     lBusBarstoolGroup.AddTool(New Button("AddCoupler", "", Me("ToolTipAddCoupler"), "electrical/BusBars_Coupler_add.png", "electrical/BusBars_Coupler_add.png", Tool.ToolSize.Normal))

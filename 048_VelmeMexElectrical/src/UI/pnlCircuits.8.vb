@@ -301,7 +301,7 @@ Partial Public Class pnlCircuits
             Case "Circuit.Cable.Form"
                 Dim C As Circuit = DirectCast(e.Cell.Row.ListObject, CircuitRow).Circuit
                 ' Sub-panel loads never get the cable-type picker.
-                If Not C.Load.LoadType = Electrical.Libraries.CatalogueProducts.LoadTypes.SubPanel Then
+                If Not C.Load.LoadType = LoadTypes.SubPanel Then
                     ' Clear the selection first so that a stale row is not left selected when no
                     ' cable type matches.
                     DBGrid2Aux.SelectedRow = Nothing

@@ -139,7 +139,7 @@ Partial Public Class pnlCircuits
 
                 ' PhaseNo is hidden when no phase is assigned, and for capacitors and metering
                 ' devices.
-                If Not (ckt.Load.PhaseNo <> PhaseNumbers.None AndAlso ckt.Load.LoadType <> LoadTypes.Capacitor) OrElse ckt.Load.LoadType = LoadTypes.Metering_Devices Then
+                If Not (ckt.Load.PhaseNo <> PhaseNos.L123 AndAlso ckt.Load.LoadType <> LoadTypes.Capacitor) OrElse ckt.Load.LoadType = LoadTypes.Metering_Devices Then
                     e.Row.Cells("Circuit.Load.PhaseNo").Hidden = True
                 Else
                     e.Row.Cells("Circuit.Load.PhaseNo").Hidden = False
@@ -384,7 +384,7 @@ Partial Public Class pnlCircuits
         ' unchanged.
         If _ES.ProjectScope = ScopeOfProject.ImprintOnly Then
 
-            For Each Cable As VelmeMex.Electrical.Elements.Cable In aCable.GetCables(NewPoles, Libraries.Cable.FourPolesCablesFilter.All, Libraries.Cable.ThreePolesCablesFilter.All)
+            For Each Cable As VelmeMex.Electrical.Libraries.Cable In aCable.GetCables(NewPoles, Libraries.Cable.FourPolesCablesFilter.All, Libraries.Cable.ThreePolesCablesFilter.All)
                 If Cable.mm2 >= ActiveCircuit.Cable.mm2 Then
                     ActiveCircuit.Cable.Grouping.libCable = Cable
                     Exit For

@@ -325,9 +325,9 @@ Partial Public Class pnlNodeData
                 ' Only the grid shown for the active node is exported. That is the PV strings grid
                 ' for a solar node and the panels grid otherwise.
                 If _pnlDistribution.IsSolarPowerPowerNodeActive Then
-                    ExportDBGridToExcel(GridPVStrings, "")
+                    Grids.ExportDBGridToExcel(GridPVStrings, "")
                 Else
-                    ExportDBGridToExcel(GridPanels, "")
+                    Grids.ExportDBGridToExcel(GridPanels, "")
                 End If
 
             Case "gridautosizecolumns"

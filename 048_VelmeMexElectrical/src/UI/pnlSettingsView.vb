@@ -53,6 +53,21 @@ Namespace UI
             Grid.Refresh()
         End Sub
 
+        Private _toolSet As WindowsForms.Toolsets.Toolset
+        ''' <summary>
+        ''' The page's tools, merged by the General tab into its own ribbon: the General tab alone,
+        ''' as the page is edited in its grid.
+        ''' </summary>
+        Public ReadOnly Property ToolSet As WindowsForms.Toolsets.Toolset
+            Get
+                If _toolSet Is Nothing Then
+                    _toolSet = New WindowsForms.Toolsets.Toolset()
+                    _toolSet.Ribbon.AddTabs(New WindowsForms.Toolsets.RibbonTab("TabGeneral", "", "", True))
+                End If
+                Return _toolSet
+            End Get
+        End Property
+
         ''' <summary>Shows the current values again (after undo, redo or a change elsewhere).</summary>
         Public Overridable Sub UpdateControls()
             Grid.Refresh()
@@ -69,7 +84,7 @@ Namespace UI
         ''' The chosen public properties of an object as a property-grid source; values are read
         ''' from and written to the object itself. A property without a setter is shown read-only.
         ''' </summary>
-        Private Class PropertySubset
+        Friend Class PropertySubset
             Implements ICustomTypeDescriptor
             Private ReadOnly _Target As Object
             Private ReadOnly _Properties As PropertyDescriptorCollection
@@ -257,9 +272,25 @@ Namespace UI
             End Get
         End Property
 
+        Private _toolSet As WindowsForms.Toolsets.Toolset
+        ''' <summary>
+        ''' The page's tools, merged by the General tab into its own ribbon: the grid tools (export
+        ''' to Excel, column sizes) on the General tab.
+        ''' </summary>
+        Public ReadOnly Property ToolSet As WindowsForms.Toolsets.Toolset
+            Get
+                If _toolSet Is Nothing Then
+                    _toolSet = New WindowsForms.Toolsets.Toolset()
+                    _toolSet.Ribbon.AddTabs(New WindowsForms.Toolsets.RibbonTab("TabGeneral", "", "", True))
+                    _toolSet.Ribbon.Tab("TabGeneral").AddGroups(WindowsForms.Toolsets.RibbonGroups.GetDBGridToolsGroup(Applications.Application.Current.Language))
+                End If
+                Return _toolSet
+            End Get
+        End Property
+
         Public Sub UpdateControls()
             GridBOQ.Rows.Clear()
-            Dim showProductNo As Boolean = _Project.ElectricalSettings.MaterialsManufacturer <> ProductManufacturer.NotSelected
+            Dim showProductNo As Boolean = _Project.ElectricalSettings.MaterialsManufacturer <> Libraries.Material.Manufacturers.Neutral
             Dim nr As Integer = 0
             For Each i In _Project.BillOfQuantity
                 nr += 1

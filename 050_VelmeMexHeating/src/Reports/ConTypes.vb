@@ -23,7 +23,7 @@ Namespace Reports
         Private _unitW As String = ""
 
 
-        Public Event FillStatusChanged(ByVal obj As IDeferredProduction, ByVal oldValue As ProductionStatus, ByVal value As ProductionStatus) Implements IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
 #End Region 'Variables
 
@@ -47,7 +47,7 @@ Namespace Reports
 #End Region 'Constructors
 
 #Region "Procedures"
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first lets FillContent run again without duplicating the content.
             Me.Content.Clear()
             Me.InitializeHeaderFooter()

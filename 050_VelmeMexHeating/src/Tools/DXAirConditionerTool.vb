@@ -274,7 +274,7 @@ Namespace Tools
 		Public Sub ClearActionDrawFigures() Implements ITool.ClearActionDrawFigures
 		End Sub
 
-		Public Sub MouseDown(e As System.Windows.Forms.MouseEventArgs, ByRef cancel As Boolean) Implements IGUITool.MouseDown
+		Public Sub MouseDown(e As System.Windows.Forms.MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseDown
 			If e.Button <> MouseButtons.Left Then Exit Sub
 
 			If ViewAction Then
@@ -282,7 +282,7 @@ Namespace Tools
 			End If
 		End Sub
 
-		Public Sub MouseUp(e As System.Windows.Forms.MouseEventArgs, ByRef cancel As Boolean) Implements IGUITool.MouseUp
+		Public Sub MouseUp(e As System.Windows.Forms.MouseEventArgs, ByRef cancel As Boolean) Implements ITool.MouseUp
 			mouseUpEventArgs = e
 
 			' The MouseUp that follows a shown context menu is swallowed whatever the button, so

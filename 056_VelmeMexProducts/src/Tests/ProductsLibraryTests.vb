@@ -26,7 +26,7 @@ Namespace Tests
     Public Class TestProductsManager
         Inherits Manager
         Public Sub New()
-            MyBase.New("English")
+            MyBase.New(Applications.Application.Current.Language)
         End Sub
         Public Overrides ReadOnly Property ProductCategories As List(Of Categories)
             Get
@@ -107,6 +107,7 @@ Namespace Tests
         <TestMethod()>
         Public Sub LibraryOpensTakesNewModelAndSaves()
             Applications.Application.SetInstance(New TestApplication())
+            Applications.Application.Current.Initialize()
             Manager.SetInstance(New TestProductsManager())
             Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), $"velmemex_products_{Guid.NewGuid}.lib")
 

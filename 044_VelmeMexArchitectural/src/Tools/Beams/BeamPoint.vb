@@ -47,7 +47,7 @@ Namespace Tools.Beams
             ' Only "Center", "Left" and "Right" are accepted; any other drawMode throws
             ' KeyNotFoundException.
             Return New Dictionary(Of String, Line.FatteningDirection) From {
-                {"Center", Line.FatteningDirection.Center},
+                {"Center", Line.FatteningDirection.Middle},
                 {"Left", Line.FatteningDirection.Left},
                 {"Right", Line.FatteningDirection.Right}
                     }(drawMode)

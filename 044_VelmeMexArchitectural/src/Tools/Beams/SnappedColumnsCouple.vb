@@ -94,8 +94,8 @@ Namespace Tools.Beams
             Dim connectingLine As New Line(Me.Column1.Bottom.Center, Me.Column2.Bottom.Center, "")
 
             'Check if the couple columns have segments facing each other
-            Dim column1FacingSegment = Me.Column1.Bottom.LineSegments.FirstOrDefault(Function(l) connectingLine.Intersects(l, Line.IntersectionType.OnBothOperands))
-            Dim column2FacingSegment = Me.Column2.Bottom.LineSegments.FirstOrDefault(Function(l) connectingLine.Intersects(l, Line.IntersectionType.OnBothOperands))
+            Dim column1FacingSegment = Me.Column1.Bottom.LineSegments.FirstOrDefault(Function(l) connectingLine.Intersects(l, Line.IntersectionType.NoExtend))
+            Dim column2FacingSegment = Me.Column2.Bottom.LineSegments.FirstOrDefault(Function(l) connectingLine.Intersects(l, Line.IntersectionType.NoExtend))
             Dim orderedSegments =
             {
                 column1FacingSegment,
@@ -133,7 +133,7 @@ Namespace Tools.Beams
             ' The main candidate runs between the midpoints of the two overlaps and is widened
             ' counter-clockwise by beamWidth.
             Dim fatBeam As Polyline = (New Line(facingSegments.First.MidPoint, facingSegments.Last.MidPoint)) _
-                                    .Fatten(beamWidth, Line.FatteningDirection.CCW)
+                                    .Fatten(beamWidth, Line.FatteningDirection.Left)
             ' The two corner candidates span the From points and the To points of the overlaps.
             ' The second is turned by pi so it extends the opposite way.
             Dim cutCorner As Polyline = Polyline.GetRectangle(New Line(facingSegments.First.FromPoint, facingSegments.Last.FromPoint), facingSegments.First.Angle, beamWidth)

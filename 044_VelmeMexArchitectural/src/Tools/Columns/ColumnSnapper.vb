@@ -59,14 +59,14 @@ Namespace Tools.Columns
                     ' and is fattened by the thickness. With length 60 and thickness 30, this
                     ' gives a 60 by 30 outline.
                     Dim resultingCoreLine As New VelmeMex.Geometry.Line(intersection, nearbyPointOrtho)
-                    currentPoint.Polyline = New VelmeMex.Geometry.Line(intersection, nearbyPointOrtho).Fatten(currentBuilding.DefaultValues.ColumnConstructionType.Thickness, VelmeMex.Geometry.Line.FatteningDirection.Proportional)
+                    currentPoint.Polyline = New VelmeMex.Geometry.Line(intersection, nearbyPointOrtho).Fatten(currentBuilding.DefaultValues.ColumnConstructionType.Thickness, VelmeMex.Geometry.Line.FatteningDirection.Middle)
                     ' if the intersection is inside the core column, we will snap to the outside
                     If currentPoint.DistanceFromLine(lineToSnapTo, True) < currentBuilding.DefaultValues.ColumnConstructionType.Thickness / 2 Then
 
                         ' Near the line, the roles swap. A 30 long core line is fattened by 60, so
                         ' the column turns 90 degrees.
                         nearbyPointOrtho = intersection.PolarTowards(currentPoint, currentBuilding.DefaultValues.ColumnConstructionType.Thickness, 0)
-                        currentPoint.Polyline = New Geometry.Line(intersection, nearbyPointOrtho).Fatten(currentBuilding.ToolSettings.ColumnLength, VelmeMex.Geometry.Line.FatteningDirection.Proportional)
+                        currentPoint.Polyline = New Geometry.Line(intersection, nearbyPointOrtho).Fatten(currentBuilding.ToolSettings.ColumnLength, VelmeMex.Geometry.Line.FatteningDirection.Middle)
                         resultingCoreLine = New Geometry.Line(intersection, nearbyPointOrtho)
                     End If
 
@@ -105,7 +105,7 @@ Namespace Tools.Columns
             End If
 
             ' Modify current Polyline
-            Dim intersection As VelmeMex.Geometry.Point = line1.GetIntersection(line2, True, VelmeMex.Geometry.Line.IntersectionType.Infinite)
+            Dim intersection As VelmeMex.Geometry.Point = line1.GetIntersection(line2, True, VelmeMex.Geometry.Line.IntersectionType.ExtendBoth)
             Dim displacedLine1 As VelmeMex.Geometry.Line = line1.GetDisplaced(intersection, line2.FromPoint)
             Dim displacedLine2 As VelmeMex.Geometry.Line = line1.GetDisplaced(intersection, line2.ToPoint)
             ' Closed four-vertex outline built from the two displaced lines.

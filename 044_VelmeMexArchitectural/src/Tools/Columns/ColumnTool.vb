@@ -734,7 +734,7 @@ Public Class ColumnTool
         proGrid.Initialize(props, True)
 
         With proGrid.Properties("Elevation")
-            .EditorType = EditorTypes.EditorNumericMinMax
+            .EditorType = EditorTypes.NumericUpDown
             .NumericIncrement = 0.1D
             .AllowEdit = True
             ' Elevation is limited to -100 to 100 in steps of 0.1 and shown with two decimals.
@@ -744,7 +744,7 @@ Public Class ColumnTool
         End With
 
         With proGrid.Properties("Height")
-            .EditorType = EditorTypes.EditorNumericMinMax
+            .EditorType = EditorTypes.NumericUpDown
             .NumericIncrement = 0.1D
             .AllowEdit = True
             ' Height uses the same range, step and format as elevation.
@@ -753,7 +753,7 @@ Public Class ColumnTool
             .Format = "N2"
         End With
 
-        proGrid.Properties("ConstructionType").SetProperties("", "", "Cat_General", True, "", EditorTypes.EditorComboBox).ComboBoxStyle = ComboBoxStyle.DropDownList
+        proGrid.Properties("ConstructionType").SetProperties("", "", "Cat_General", True, "", EditorTypes.ComboBox).ComboBoxStyle = ComboBoxStyle.DropDownList
         ' The combo box offers only construction types whose element type is Columns.
         proGrid.Properties("ConstructionType").ComboBoxItems.AddRange((From c In GetApplicableConstructionTypes()
                                                                        Select New XComboItem(c.Description, c)))

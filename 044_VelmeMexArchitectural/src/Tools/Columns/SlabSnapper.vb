@@ -40,7 +40,7 @@ Namespace Tools.Columns
 
                     'make the column polyline that points to the line segment
                     Dim skeletonToEdge = extendedPoint.PolarTowards(point, building.ToolSettings.ColumnLength)
-                    point.Polyline = (New Line(extendedPoint, skeletonToEdge)).Fatten(building.DefaultValues.ColumnConstructionType.Thickness, Line.FatteningDirection.CenteredInLine)
+                    point.Polyline = (New Line(extendedPoint, skeletonToEdge)).Fatten(building.DefaultValues.ColumnConstructionType.Thickness, Line.FatteningDirection.Middle)
                     ' Within half the thickness, length and thickness swap roles: the skeleton is
                     ' one thickness long and is fattened by the column length.
                     If point.DistanceFromLine(nearbyLine, True, extendedPoint) < building.DefaultValues.ColumnConstructionType.Thickness / 2 Then
@@ -48,7 +48,7 @@ Namespace Tools.Columns
                         'search for another nearer point to snapped (column's center line)
                         skeletonToEdge = extendedPoint.PolarTowards(point, building.DefaultValues.ColumnConstructionType.Thickness)
                         'calculate the skeleton of the new column
-                        point.Polyline = (New Line(extendedPoint, skeletonToEdge)).Fatten(building.ToolSettings.ColumnLength, Line.FatteningDirection.CenteredInLine)
+                        point.Polyline = (New Line(extendedPoint, skeletonToEdge)).Fatten(building.ToolSettings.ColumnLength, Line.FatteningDirection.Middle)
                     End If
 
                     ' The first slab that qualifies wins, and the remaining slabs are not checked.

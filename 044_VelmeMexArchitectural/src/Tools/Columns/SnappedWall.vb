@@ -32,7 +32,7 @@ Namespace Tools.Columns
       Dim addedCutLines As New List(Of Line)
       For Each segment In polyline.LineSegments
         ''then, deduce the points of Intersection
-        Dim intersect As Point = Wall.MiddleLine.GetIntersection(segment, True, Line.IntersectionType.None)
+        Dim intersect As Point = Wall.MiddleLine.GetIntersection(segment, True, Line.IntersectionType.NoExtend)
         If intersect Is Nothing Then Continue For
         ''Create a line through the intersection, long enough to cross the Wall.
         Dim cutline As Line = Line.FromCenter(intersect, 10, segment.Angle)

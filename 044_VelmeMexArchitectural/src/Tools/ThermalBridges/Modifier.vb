@@ -28,7 +28,7 @@ Namespace Tools.ThermalBridges
 
         Private Shared Function GetDeleteChanges(undoCommand As Command, targetBuilding As Building) As IEnumerable(Of UndoableChange)
             Dim attachedElements = undoCommand.Changes _
-                .Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.Deleted) _
+                .Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.DeleteObject) _
                 .Select(Function(c) c.DataObject) _
                 .ToList()
 
@@ -197,7 +197,7 @@ Namespace Tools.ThermalBridges
         ''' </summary>
         Private Shared Function GetOpeningElevationChange(undoCommand As Command) As UndoableChange
             Return undoCommand.Changes.
-                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangedProperty).
+                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue).
                 Where(Function(c) TypeOf c.DataObject Is Opening).
                 Where(Function(c) c.PropertyName = NameOf(Opening.Elevation)).
                 FirstOrDefault()
@@ -205,7 +205,7 @@ Namespace Tools.ThermalBridges
 
         Private Shared Function GetOpeningHeightChange(undoCommand As Command) As UndoableChange
             Return undoCommand.Changes.
-                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangedProperty).
+                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue).
                 Where(Function(c) TypeOf c.DataObject Is Opening).
                 Where(Function(c) c.PropertyName = NameOf(Opening.Height)).
                 FirstOrDefault()
@@ -213,7 +213,7 @@ Namespace Tools.ThermalBridges
 
         Private Shared Function GetOpeningWidthChange(undoCommand As Command) As UndoableChange
             Return undoCommand.Changes.
-                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangedProperty).
+                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue).
                 Where(Function(c) TypeOf c.DataObject Is Opening).
                 Where(Function(c) c.PropertyName = NameOf(Opening.Width)).
                 FirstOrDefault()
@@ -222,7 +222,7 @@ Namespace Tools.ThermalBridges
         Private Shared Function GetMoveGripChanges(undoCommand As Command) As IEnumerable(Of UndoableChange)
             Return undoCommand.Changes.
                 Where(Function(c) TypeOf c.DataObject Is Opening).
-                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangedProperty).
+                Where(Function(c) c.ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue).
                 Where(Function(c) {NameOf(Opening.FromPoint), NameOf(Opening.ToPoint)}.Contains(c.PropertyName)).
                 Where(Function(c) Not CType(c.OldValue, Point).Equals2D(CType(c.NewValue, Point), 0.001))
         End Function

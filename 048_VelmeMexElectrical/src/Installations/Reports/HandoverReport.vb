@@ -8,7 +8,7 @@ Namespace Installations.Reports
         Private _document As Documents.Document
         Private _project As ElectricalProject
         Private _reportsData As ReportsData
-        Private _yde As YDE
+        Private _yde As Installations.YDE
         Private _symbols As IList(Of Elements.eSymbol)
 
         Private Arial12 As Style

@@ -8,9 +8,9 @@ Public Class HandoverReportELOT60364
     '==================================================================================================
 #Region "Props & ctors"
     Private _Doc As Document
-    Private _IP As InspectionProtocol
+    Private _IP As Installations.InspectionProtocol
     Private _El As Electrician
-    Private _YDE As YDE
+    Private _YDE As Installations.YDE
     Private _PPC As Elements.DistributionNode
     Private _Rooms As New ExtendedList(Of Architectural.Elements.Room)
     Private _ReportsData As ReportsData

@@ -8,9 +8,9 @@ Namespace Installations.Reports
 Public Class HandoverReportOld : Inherits Documents.Section
 
     Private _Doc As Documents.Document
-    Private _IP As InspectionProtocol
+    Private _IP As Installations.InspectionProtocol
     Private _El As Electrician
-    Private _YDE As YDE
+    Private _YDE As Installations.YDE
     Private _PPC As Elements.DistributionNode
     Private _Rooms As New TSystem.ComponentModel.ExtendedList(Of Architectural.Elements.Room)
     Private _ReportsData As ReportsData

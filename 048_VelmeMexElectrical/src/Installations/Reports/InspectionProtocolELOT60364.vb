@@ -20,8 +20,8 @@ Namespace Installations.Reports
 
         Private _Doc As Document
         Private _project As ElectricalProject
-        Private _IP As InspectionProtocol
-        Private _YDE As YDE
+        Private _IP As Installations.InspectionProtocol
+        Private _YDE As Installations.YDE
         Private _El As Electrician
         Private _PPCNode As DistributionNode
         Private _S As Settings

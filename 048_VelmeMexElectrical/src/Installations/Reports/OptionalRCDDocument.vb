@@ -15,8 +15,8 @@ Public Class OptionalRCDDocument
     Inherits VelmeMex.Documents.Section
 
     Private _Doc As Documents.Document
-    Private _IP As InspectionProtocol
-    Private _YDE As YDE
+    Private _IP As Installations.InspectionProtocol
+    Private _YDE As Installations.YDE
     Private _El As Electrician
     Private _PPCNode As DistributionNode
     Private _S As Settings

@@ -3,9 +3,9 @@ Namespace Installations.Reports
 Public Class YDKE_OLD : Inherits Section
 
     Dim _Doc As Document
-    Dim _IP As InspectionProtocol
-    Dim _YDE As YDE
-    Dim _YDKE As YDKE
+    Dim _IP As Installations.InspectionProtocol
+    Dim _YDE As Installations.YDE
+    Dim _YDKE As Installations.YDKE
     Dim _El As Electrician
     Dim _MP As Pinakas
     Dim _S As Settings

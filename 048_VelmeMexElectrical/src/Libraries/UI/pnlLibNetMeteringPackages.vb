@@ -43,7 +43,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
     Private _units As Units
     Private _libPackages As NetMeteringPackages
     Private _ActivePackage As NetMeteringPackage = Nothing
-    Private _ActiveManufacturer As Libraries.Manufacturer = Nothing
+    Private _ActiveManufacturer As VelmeMex.Libraries.Manufacturer = Nothing
 
     Public ReadOnly Property HelpTopic As String = "libraries/netmeteringpackages" Implements IHasHelp.HelpTopic
 
@@ -73,7 +73,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         ' With nothing selected (for example an empty library), the tool states are left as they
         ' were.
         If MyTree.SelectedNode Is Nothing Then Exit Sub
-        ToolSet.GetTool("DeleteManufacturer").Enabled = TypeOf MyTree.SelectedNode.Tag Is Libraries.Manufacturer Or TypeOf MyTree.SelectedNode.Tag Is Category
+        ToolSet.GetTool("DeleteManufacturer").Enabled = TypeOf MyTree.SelectedNode.Tag Is VelmeMex.Libraries.Manufacturer Or TypeOf MyTree.SelectedNode.Tag Is Category
         ToolSet.GetTool("AddPackage").Enabled = TypeOf MyTree.SelectedNode.Tag Is Category Or TypeOf MyTree.SelectedNode.Tag Is NetMeteringPackage
         ToolSet.GetTool("DeletePackage").Enabled = TypeOf MyTree.SelectedNode.Tag Is NetMeteringPackage
         RaiseEvent UpdateVisualisedToolset(ToolSet.Ribbon, False)
@@ -197,7 +197,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         MyTree.Nodes.Clear()
         MyTree.ImageList = ImList
 
-        For Each manu As Libraries.Manufacturer In _libPackages.Manufacturers.Sort("Name", ComponentModel.ListSortDirection.Ascending)
+        For Each manu As VelmeMex.Libraries.Manufacturer In _libPackages.Manufacturers.Sort("Name", ComponentModel.ListSortDirection.Ascending)
             Dim nodeMan = MyTree.Nodes.Add(key:=$"{manu.guid}", text:=manu.Name, imageKey:="Manufacturer", selectedImageKey:="Manufacturer")
             nodeMan.Tag = manu
             nodeMan.Expand()
@@ -243,8 +243,8 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         ' The first Case whose type test is true wins. Each node's Tag is a brand, a category or a
         ' package.
         Select Case True
-            Case TypeOf e.Node.Tag Is Libraries.Manufacturer
-                _ActiveManufacturer = DirectCast(e.Node.Tag, Libraries.Manufacturer)
+            Case TypeOf e.Node.Tag Is VelmeMex.Libraries.Manufacturer
+                _ActiveManufacturer = DirectCast(e.Node.Tag, VelmeMex.Libraries.Manufacturer)
                 _XPGManufacturer.Control.BringToFront()
                 InitializePGManufacturer(_ActiveManufacturer)
                 ' Clearing the package makes UpdateImages return at once and SelectedPackage
@@ -257,7 +257,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
                 ' A package node always sits two levels below its brand (brand, then phase
                 ' category, then package), so the grandparent's Tag is the brand. This cast breaks
                 ' if the tree depth built in LoadMyTree or AddManufacturer changes.
-                _ActiveManufacturer = DirectCast(e.Node.Parent.Parent.Tag, Libraries.Manufacturer)
+                _ActiveManufacturer = DirectCast(e.Node.Parent.Parent.Tag, VelmeMex.Libraries.Manufacturer)
 
                 _XPGPackage.Control.BringToFront()
                 InitializePGPackage(_ActivePackage)
@@ -265,7 +265,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
 
             Case TypeOf e.Node.Tag Is Category
                 ' A category node's parent is always its brand node.
-                _ActiveManufacturer = CType(e.Node.Parent.Tag, Libraries.Manufacturer)
+                _ActiveManufacturer = CType(e.Node.Parent.Tag, VelmeMex.Libraries.Manufacturer)
                 UpdateGridPackages()
                 GridPackages.BringToFront()
                 ' The grid caption reads "Brand , Category".
@@ -335,7 +335,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
             ' The number is only a default label. With 4 brands in the library, the new one is
             ' named "Brand name 5".
             Dim newID As Integer = _libPackages.Manufacturers.Count + 1
-            Dim Manu As New Libraries.Manufacturer($"{L("Brand name", "Εμπορικό σήμα")} {newID}")
+            Dim Manu As New VelmeMex.Libraries.Manufacturer($"{L("Brand name", "Εμπορικό σήμα")} {newID}")
 
             'Create two composite categories
             Dim PhasesSingle As New Category(1, "Μονοφασικά Φ/Β πακέτα Net metering", "Single-phase PV net metering packages")
@@ -612,7 +612,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
 #End Region
 
 #Region "PGManufacturer"
-    Private Sub InitializePGManufacturer(source As Libraries.Manufacturer)
+    Private Sub InitializePGManufacturer(source As VelmeMex.Libraries.Manufacturer)
 
         _XPGManufacturer.Categorized = True
         _XPGManufacturer.Initialize({"Name", "Website"}, CanEdit, False)
@@ -629,7 +629,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         For Each myItem In cmd.Changes
             Select Case myItem.PropertyName.ToLowerInvariant
                 Case "name"
-                    If MyTree.SelectedNode IsNot Nothing AndAlso TypeOf MyTree.SelectedNode.Tag Is Libraries.Manufacturer Then
+                    If MyTree.SelectedNode IsNot Nothing AndAlso TypeOf MyTree.SelectedNode.Tag Is VelmeMex.Libraries.Manufacturer Then
                         ' Only the brand node's caption follows a rename. Package and category
                         ' captions keep their own text.
                         MyTree.SelectedNode.Text = myItem.NewValue.ToString
@@ -652,12 +652,12 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         If MyTree.SelectedNode Is Nothing Then Exit Sub
 
         Select Case True
-            Case TypeOf MyTree.SelectedNode.Tag Is Libraries.Manufacturer
-                Dim Manu As Libraries.Manufacturer = CType(MyTree.SelectedNode.Tag, Libraries.Manufacturer)
+            Case TypeOf MyTree.SelectedNode.Tag Is VelmeMex.Libraries.Manufacturer
+                Dim Manu As VelmeMex.Libraries.Manufacturer = CType(MyTree.SelectedNode.Tag, VelmeMex.Libraries.Manufacturer)
                 _xGridPackages.Datasource = _libPackages(Manu)
                 _xGridPackages.Update()
             Case TypeOf MyTree.SelectedNode.Tag Is Category
-                Dim Manu As Libraries.Manufacturer = CType(MyTree.SelectedNode.Parent.Tag, Libraries.Manufacturer)
+                Dim Manu As VelmeMex.Libraries.Manufacturer = CType(MyTree.SelectedNode.Parent.Tag, VelmeMex.Libraries.Manufacturer)
                 Dim cat As Category = CType(MyTree.SelectedNode.Tag, Category)
                 Dim Phases As Integer = cat.ID
                 ' The grid shows only the packages of the selected brand with the category's phase

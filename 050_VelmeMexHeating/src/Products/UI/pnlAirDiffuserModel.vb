@@ -26,7 +26,7 @@ Public Class pnlAirDiffuserModel
         UpdateUnits([lib].Units)
     End Sub
 
-    Public Sub UpdateUnits(Units As Units)
+    Public Sub UpdateUnits(Units As Units) Implements IModelSpecificPanel.UpdateUnits
         Me.units = Units
         DrawChart()
     End Sub
@@ -75,13 +75,13 @@ Public Class pnlAirDiffuserModel
         End Get
     End Property
 
-    ReadOnly Property HasNavigator As Boolean Implements INavigatable.HasNavigator
+    ReadOnly Property HasNavigator As Boolean Implements IModelSpecificPanel.HasNavigator
         Get
             Return False
         End Get
     End Property
 
-    Property CurrentModelTable(Optional locked As Boolean = False) As ModelTable Implements INavigatable.CurrentModelTable
+    Property CurrentModelTable(Optional locked As Boolean = False) As ModelTable Implements IModelSpecificPanel.CurrentModelTable
         Get
             Return _table
         End Get
@@ -91,7 +91,7 @@ Public Class pnlAirDiffuserModel
         End Set
     End Property
 
-    Property CurrentModel(Optional locked As Boolean = False) As Model Implements INavigatable.CurrentModel
+    Property CurrentModel(Optional locked As Boolean = False) As Model Implements IModelSpecificPanel.CurrentModel
         Get
             Return _model
         End Get

@@ -310,12 +310,12 @@ Partial Public Class pnlAirDiffuserModelSpecific
 
 #End Region
 #Region "Implementation of IModelSpecificPanel"
-    Public ReadOnly Property Title() As String Implements IModelSpecificPanel.Title, ITabControlPanel.Title
+    Public ReadOnly Property Title() As String Implements IModelSpecificPanel.Title
         Get
             Return SimpleLocalization.L("Model specific data", "Ειδικά δεδομένα μοντέλου")
         End Get
     End Property
-    Public ReadOnly Property Icon() As String Implements IModelSpecificPanel.Icon, ITabControlPanel.Icon
+    Public ReadOnly Property Icon() As String Implements IModelSpecificPanel.Icon
         Get
             Return VelmeMex.Products.Manager.Instance.GetImageName(VelmeMex.Products.Categories.HeatingEmmiterDraw)
         End Get

@@ -15,7 +15,7 @@ Namespace UI.HeatLoad
             Me.project = project
         End Sub
 
-        Public Sub Load(tree As TreeView)
+        Public Sub Load(tree As System.Windows.Forms.TreeView)
             ' Every ImageKey used by the nodes below must be a key in ImagesKeyFilePairs, or that
             ' node is drawn without an icon.
             tree.ImageList = Treeview.GetImageList(ImagesKeyFilePairs)
@@ -29,7 +29,7 @@ Namespace UI.HeatLoad
             Treeview.SetTreeViewTheme(tree)
         End Sub
 
-        Private Function GetBuildingNode(tree As TreeView) As TreeNode
+        Private Function GetBuildingNode(tree As System.Windows.Forms.TreeView) As TreeNode
             Dim buildingNode As TreeNode = tree.AddNode("Building", GetNodeNameAndHeatLoad(project.Building), ImageKey:="Building", Tag:=project.Building)
             buildingNode.AddNode("Settings", SimpleLocalization.L("Settings", "Ρυθμίσεις"), ImageKey:="Settings", Tag:=project.HeatingSettings)
             project.Building.Flats.ToList.ForEach(Sub(flat As Flat)
@@ -75,7 +75,7 @@ Namespace UI.HeatLoad
         ''' Only the node text is rebuilt, not the structure. It relies on each tag still being the
         ''' object that GetRoomsOf and GetItemText recognise.
         ''' </summary>
-        Public Sub UpdatePhiHL(tree As TreeView)
+        Public Sub UpdatePhiHL(tree As System.Windows.Forms.TreeView)
             Dim allNodes As IEnumerable(Of TreeNode) = tree.FlattenNodes
             Dim nodes = allNodes.Where(Function(node) node.Tag IsNot Nothing)
             For Each node As TreeNode In nodes

@@ -227,7 +227,7 @@ Namespace Tools.Roofs.Handlers
 
 			' Only the first edge the ray crosses is used. Nothing means no edge was hit, and
 			' callers filter it out.
-			Dim ip As Geometry.Point = intersectedEdges.Where(Function(e) e IsNot Nothing).Select(Function(e) e.GetIntersection(ray, True, Geometry.Line.IntersectionType.OnSegments)).Where(Function(p) p IsNot Nothing).FirstOrDefault()
+			Dim ip As Geometry.Point = intersectedEdges.Where(Function(e) e IsNot Nothing).Select(Function(e) e.GetIntersection(ray, True, Geometry.Line.IntersectionType.NoExtend)).Where(Function(p) p IsNot Nothing).FirstOrDefault()
 			If ip Is Nothing Then
 				Return Nothing
 			Else
@@ -300,7 +300,7 @@ Namespace Tools.Roofs.Handlers
 
 		Private Function GetIntersectedEdge(roofFace As Elements.RoofFace, ray As Geometry.Line) As Geometry.Line
 
-			Return roofFace.Edges.FirstOrDefault(Function(e) e.GetIntersection(ray, True, Geometry.Line.IntersectionType.OnSegments) IsNot Nothing)
+			Return roofFace.Edges.FirstOrDefault(Function(e) e.GetIntersection(ray, True, Geometry.Line.IntersectionType.NoExtend) IsNot Nothing)
 
 		End Function
 

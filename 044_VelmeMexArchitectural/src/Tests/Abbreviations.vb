@@ -1,0 +1,455 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Architectural.Elements
+Imports VelmeMex.Architectural.Tools
+Imports VelmeMex.Architectural.UI
+Imports VelmeMex.Geometry
+Imports VelmeMex.Tests
+Imports VelmeMex.WindowsForms.Infragistics
+Imports Point = VelmeMex.Geometry.Point
+
+Namespace Tests
+''' <summary>
+''' Short helpers that drive the building model editor of the program under test, the way a user
+''' does: ribbon tools, clicks on the 2D editor, context menu items and property grid values. They
+''' go through the test bed of VelmeMex.Tests (TestBed.Current), so a program test bed must be
+''' running. The ribbon helpers of VelmeMex.Tests.Abbreviations (ClickRibbonButton, frm, ...) are
+''' used as they are and not repeated here.
+''' </summary>
+Public Module Abbreviations
+
+#Region "Enumerations"
+
+    ''' <summary>
+    ''' Which floor is active after AddFloor, and where the new floor goes.
+    ''' </summary>
+    Public Enum SetActiveFloorOptions
+        ''' <summary>The new floor goes on top and the floor active before stays active.</summary>
+        None = 0
+        ''' <summary>The new floor goes on top and becomes the active floor (what the ribbon button does).</summary>
+        SetNewFloorAsActive = 1
+        ''' <summary>The new floor goes right above the active floor, which stays active.</summary>
+        ActiveFloorAbove = 2
+        ''' <summary>The new floor goes right below the active floor, which stays active.</summary>
+        ActiveFloorBelow = 3
+        ''' <summary>The same as SetNewFloorAsActive.</summary>
+        SetToNew = SetNewFloorAsActive
+        ''' <summary>The new floor goes on top and becomes active: the same as SetNewFloorAsActive.</summary>
+        SetToTop = SetNewFloorAsActive
+    End Enum
+
+    ''' <summary>
+    ''' The roof types of the roof tool's "RoofType" menu ("RoofType" &amp; name is the button key).
+    ''' </summary>
+    Public Enum RoofType
+        [Single]
+        [Double]
+        Skeleton
+    End Enum
+
+    ''' <summary>
+    ''' The roof states of the roof tool's "RoofState" menu ("RoofState" &amp; name is the button key).
+    ''' </summary>
+    Public Enum RoofState
+        Open
+        Closed
+    End Enum
+
+#End Region
+
+#Region "Project, building, panel"
+
+    Public ReadOnly Property prjb As IProjectWithBuilding
+        Get
+            Return CType(TestBed.Current.project, IProjectWithBuilding)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The building of the project the test bed holds now.
+    ''' </summary>
+    Public ReadOnly Property bld As Building
+        Get
+            Return prjb.Building
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The building model panel: the focused panel when it is one, otherwise the one panel of the
+    ''' main form.
+    ''' </summary>
+    Public ReadOnly Property pnl As pnlBuildingModel
+        Get
+            Dim focused = TryCast(VelmeMex.Tests.Abbreviations.frm.FocusedPanel, pnlBuildingModel)
+            If focused IsNot Nothing Then Return focused
+            Return VelmeMex.Tests.Abbreviations.GetPanel(Of pnlBuildingModel)()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The last element added to the building, or Nothing when it has none.
+    ''' </summary>
+    Public ReadOnly Property LastElement As Element
+        Get
+            Return bld.Elements.LastOrDefault
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The elements selected on the active floor, in the order they were selected.
+    ''' </summary>
+    Public ReadOnly Property SelectedElements As IEnumerable(Of Element)
+        Get
+            Return bld.ActiveFloor.Selection.ToList
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The selected element when exactly one is selected, otherwise Nothing.
+    ''' </summary>
+    Public ReadOnly Property SelectedElement As Element
+        Get
+            Dim sel = bld.ActiveFloor.Selection
+            If sel.Count = 1 Then Return sel(0)
+            Return Nothing
+        End Get
+    End Property
+
+    Public Function GetActiveTool() As ITool
+        Return pnl.ActiveTool
+    End Function
+
+    ''' <summary>
+    ''' Starts the test from a new project (one floor, no elements) and shows the building model.
+    ''' </summary>
+    Public Sub ClearBuilding()
+        VelmeMex.Tests.Abbreviations.Reset()
+        ClickBuildingModelRibbonTab()
+    End Sub
+
+    Public Sub ClickBuildingModelRibbonTab()
+        VelmeMex.Tests.Abbreviations.frm.ClickBuildingModelRibbonTab()
+    End Sub
+
+    ''' <summary>
+    ''' Adds a floor through the ribbon's AddFloor button. An empty name keeps the name the program
+    ''' proposes; without an elevation the new floor goes on top, or right above or below the active
+    ''' floor as the option says. Returns the new floor.
+    ''' </summary>
+    Public Function AddFloor(Optional options As SetActiveFloorOptions = SetActiveFloorOptions.SetNewFloorAsActive,
+                             Optional name As String = "",
+                             Optional elevation As Double? = Nothing) As Floor
+        Dim previous As Floor = bld.ActiveFloor
+        Dim before As List(Of Floor) = bld.Floors.ToList
+        If elevation.HasValue Then
+            frmGetFloorProperties.MockedNewFloorElevation = elevation
+        ElseIf options = SetActiveFloorOptions.ActiveFloorAbove Then
+            frmGetFloorProperties.MockedNewFloorElevation = previous.Elevation + previous.Height
+        ElseIf options = SetActiveFloorOptions.ActiveFloorBelow Then
+            ' The new floor gets the height of the active one, so it ends where the active begins.
+            frmGetFloorProperties.MockedNewFloorElevation = bld.Floors.Min(Function(f) f.Elevation) - previous.Height
+        End If
+        If Not String.IsNullOrWhiteSpace(name) Then frmGetFloorProperties.MockedNewFloorName = name
+
+        ClickBuildingModelRibbonTab()
+        VelmeMex.Tests.Abbreviations.ClickRibbonButton("AddFloor")
+        Dim newFloor As Floor = bld.Floors.Except(before).Single
+
+        Select Case options
+            Case SetActiveFloorOptions.None, SetActiveFloorOptions.ActiveFloorAbove, SetActiveFloorOptions.ActiveFloorBelow
+                SelectFloor(previous)
+        End Select
+        Return newFloor
+    End Function
+
+    Public Sub SelectFloor(floor As Floor)
+        bld.ActiveFloor = floor
+    End Sub
+
+#End Region
+
+#Region "Tools"
+
+    ''' <summary>
+    ''' Clicks the ribbon button of a building model tool, e.g. "Wall" clicks "WallTool".
+    ''' </summary>
+    Public Sub ClickTool(toolKey As String)
+        VelmeMex.Tests.Abbreviations.frm.ClickRibbonTool(toolKey)
+    End Sub
+
+    Public Sub ClickArrowTool()
+        ClickTool("Arrow")
+    End Sub
+
+    Public Sub ClickWallTool()
+        ClickTool("Wall")
+    End Sub
+
+    Public Sub ClickWindowTool()
+        ClickTool("Window")
+    End Sub
+
+    Public Sub ClickDoorTool()
+        ClickTool("Door")
+    End Sub
+
+    Public Sub ClickRoomTool()
+        ClickTool("Room")
+    End Sub
+
+    Public Sub ClickBeamTool()
+        ClickTool("Beam")
+    End Sub
+
+    ''' <summary>
+    ''' Starts the slab tool. With a construction type, that type is picked in the tool's gallery.
+    ''' </summary>
+    Public Sub ClickSlabTool(Optional constructionType As ConstructionType = Nothing)
+        ClickTool("Slab")
+        If constructionType IsNot Nothing Then
+            VelmeMex.Tests.Abbreviations.SetRibbonGalleryValue("SlabConstructionTypes", constructionType)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Starts the slab tool with the first slab construction type of a floor over open air
+    ''' (pilotis), when the building has one.
+    ''' </summary>
+    Public Sub ClickSlabTool_Pilotis()
+        Dim pilotis = bld.ConstructionTypes.FirstOrDefault(
+            Function(c) c.ElementType = ConstructionType.ElementTypes.Slabs AndAlso
+                        c.UmaxCategory = ConstructionType.UMaxRestrictionsCategory.ExposedFloor_UFA_max)
+        ClickSlabTool(pilotis)
+        VelmeMex.Tests.Abbreviations.ClickRibbonButton("SlabFloor")
+    End Sub
+
+    ''' <summary>
+    ''' Starts the column tool. With snapToWalls, the "snap to walls and slabs" button is set to it.
+    ''' </summary>
+    Public Function ClickColumnTool(Optional snapToWalls As Boolean? = Nothing) As Columns.ColumnTool
+        ClickTool("Column")
+        If snapToWalls.HasValue AndAlso
+           VelmeMex.Tests.Abbreviations.GetRibbonStateButtonValue("ColumnSnapWall") <> snapToWalls.Value Then
+            VelmeMex.Tests.Abbreviations.ClickRibbonButton("ColumnSnapWall")
+        End If
+        Return TryCast(pnl.ActiveTool, Columns.ColumnTool)
+    End Function
+
+    Public Sub ClickRoofTool(type As RoofType, state As RoofState)
+        ClickTool("Roof")
+        VelmeMex.Tests.Abbreviations.ClickRibbonButton("RoofType" & type.ToString)
+        VelmeMex.Tests.Abbreviations.ClickRibbonButton("RoofState" & state.ToString)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the "Finish" item of the active tool's context menu.
+    ''' </summary>
+    Public Sub ClickFinishContextMenuItem()
+        pnl.Editor2d.UnitTestsUpdateContextMenu()
+        Dim finish = pnl.ContextMenuItems.FirstOrDefault(Function(i) i.Name = "cmnuFinish")
+        If finish IsNot Nothing Then
+            pnl.ClickContextMenuItem(finish.Text)
+        Else
+            pnl.ClickContextMenuItem("Finish", "Τέλος")
+        End If
+    End Sub
+
+    Public Sub ClickContextMenuItem(captionLike As String())
+        pnl.ClickContextMenuItem(captionLike)
+    End Sub
+
+    ''' <summary>
+    ''' Adds a column at (x, y) with the column tool and returns it.
+    ''' </summary>
+    Public Function AddColumn(Optional x As Double = 0, Optional y As Double = 0, Optional snapToWalls As Boolean = True) As Column
+        ClickColumnTool(snapToWalls)
+        Click(x, y)
+        Return bld.Elements.OfType(Of Column).Last
+    End Function
+
+    ''' <summary>
+    ''' Adds a beam with one click at (x, y), where it snaps to the columns around, and returns it.
+    ''' </summary>
+    Public Function AddBeam(x As Double, y As Double) As Beam
+        ClickBeamTool()
+        Click(x, y)
+        Return bld.Elements.OfType(Of Beam).Last
+    End Function
+
+#End Region
+
+#Region "Clicks"
+
+    Public Sub Click(x As Double, y As Double)
+        pnl.Editor2dClick(x, y, MouseButtons.Left, Keys.None)
+    End Sub
+
+    ''' <summary>
+    ''' A left click at the point; Nothing clicks a random point.
+    ''' </summary>
+    Public Sub Click(point As Point, Optional modifierKeys As Keys = Keys.None)
+        pnl.Editor2dClick(point, MouseButtons.Left, modifierKeys)
+    End Sub
+
+    ''' <summary>
+    ''' One click at each point, in order.
+    ''' </summary>
+    Public Sub Click(ParamArray points As Point())
+        For Each p In points
+            Click(p, Keys.None)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' One click at each {x, y} pair, in order: Click({0, 0}, {10, 0}, {10, 5}).
+    ''' </summary>
+    Public Sub Click(ParamArray coordinates As Double()())
+        For Each xy In coordinates
+            Click(xy(0), xy(1))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the corners of a box counter-clockwise from (x, y). With offset, width and height
+    ''' are the sides of the box; without, they are the coordinates of the opposite corner. With
+    ''' connect, the first corner is clicked again at the end, which closes the outline.
+    ''' </summary>
+    Public Sub ClickBoxPoints(x As Double, y As Double, width As Double, height As Double,
+                              Optional offset As Boolean = True, Optional connect As Boolean = True)
+        Dim x2 As Double = If(offset, x + width, width)
+        Dim y2 As Double = If(offset, y + height, height)
+        Click(x, y)
+        Click(x2, y)
+        Click(x2, y2)
+        Click(x, y2)
+        If connect Then Click(x, y)
+    End Sub
+
+    Public Sub ClickBoxPoints(corner As Point, width As Double, height As Double,
+                              Optional offset As Boolean = True, Optional connect As Boolean = True)
+        ClickBoxPoints(corner.X, corner.Y, width, height, offset, connect)
+    End Sub
+
+    ''' <summary>
+    ''' A square of the given side from the corner.
+    ''' </summary>
+    Public Sub ClickBoxPoints(corner As Point, size As Double, Optional connect As Boolean = True)
+        ClickBoxPoints(corner.X, corner.Y, size, size, True, connect)
+    End Sub
+
+    Public Sub ClickBoxPoints(box As Box, Optional connect As Boolean = True)
+        ClickBoxPoints(box.Left, box.Bottom, box.Width, box.Height, True, connect)
+    End Sub
+
+    ''' <summary>
+    ''' Presses at the first point, moves to the second and releases there.
+    ''' </summary>
+    Public Sub ClickAndDrag(fromPoint As Point, toPoint As Point, Optional modifierKeys As Keys = Keys.None)
+        pnl.Editor2dMouseDownMoveMouseUp_ToSimulateMove(fromPoint, toPoint, modifierKeys)
+    End Sub
+
+    Public Sub ClickAndDrag(x1 As Double, y1 As Double, x2 As Double, y2 As Double)
+        ClickAndDrag(New Point(x1, y1, 0, -1, -1), New Point(x2, y2, 0, -1, -1), Keys.None)
+    End Sub
+
+    Public Function TestActionDraw(x As Double, y As Double) As ActionDrawResult
+        Return pnl.TestActionDraw(x, y)
+    End Function
+
+    Public Function TestActionDraw(point As Point) As ActionDrawResult
+        Return pnl.TestActionDraw(point)
+    End Function
+
+    ''' <summary>
+    ''' The cursor a millimetre off (x, y) in both directions, so it is near the point without
+    ''' standing exactly on it.
+    ''' </summary>
+    Public Function TestActionDraw_SlightltOffset(x As Double, y As Double) As ActionDrawResult
+        Const SlightOffset As Double = 0.001
+        Return pnl.TestActionDraw(x + SlightOffset, y + SlightOffset)
+    End Function
+
+    ''' <summary>
+    ''' Zooms the 2D editor in four times, so snapping distances, which follow the pixel size,
+    ''' shrink too.
+    ''' </summary>
+    Public Sub ZoomCloser()
+        pnl.Editor2dSetViewSize(pnl.Editor2d.Document.ActiveLayOut.ViewSize / 4)
+    End Sub
+
+#End Region
+
+#Region "Property grid"
+
+    ''' <summary>
+    ''' Sets a property of the selected element (of the active floor when nothing is selected)
+    ''' through the property grid, as if the user had typed the value.
+    ''' </summary>
+    Public Sub SetPropertyGridValue(propertyName As String, value As Object)
+        Dim target As Object = If(SelectedElement, CObj(bld.ActiveFloor))
+        Dim oldValue As Object = Nothing
+        Dim prop = target.GetType.GetProperty(propertyName)
+        If prop IsNot Nothing Then oldValue = prop.GetValue(target)
+        pnl.Editor2dSimulatePropertyGridValueChange(propertyName, oldValue, value)
+    End Sub
+
+    Public Function GetPropertyGridTextualRepresentation(Optional options As PropertyGridStringificationOptions = Nothing) As String
+        Return pnl.GetPropertyGridTextualRepresentation(options)
+    End Function
+
+#End Region
+
+#Region "Asserts"
+
+    Public Sub AssertDoublesAreEqual(expected As Double, actual As Double, delta As Double)
+        Assert.AreEqual(expected, actual, delta)
+    End Sub
+
+#End Region
+
+End Module
+
+''' <summary>
+''' Roof outlines the roof tests draw.
+''' </summary>
+Public Class RoofPolylines
+    ''' <summary>
+    ''' A Γ-shaped outline with arms 5 wide in a 10 by 10 square, clicked clockwise from (0, 10)
+    ''' and closed on its first point.
+    ''' </summary>
+    Public Shared ReadOnly Property GammaShapePoints As Point()
+        Get
+            Return {New Point(0, 10), New Point(10, 10), New Point(10, 0), New Point(5, 0),
+                    New Point(5, 5), New Point(0, 5), New Point(0, 10)}
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A T-shaped outline of four 5 by 5 squares (three in a row and one on the middle), starting
+    ''' at (0, 0).
+    ''' </summary>
+    Public Shared ReadOnly Property TetrisBrickShape As Polyline
+        Get
+            Return New Polyline(True, New Point(0, 0), New Point(15, 0), New Point(15, 5), New Point(10, 5),
+                                New Point(10, 10), New Point(5, 10), New Point(5, 5), New Point(0, 5))
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Points on one line: no area, so no roof can be built on it.
+    ''' </summary>
+    Public Shared ReadOnly Property Invalid As Polyline
+        Get
+            Return New Polyline(True, New Point(0, 0), New Point(5, 0), New Point(10, 0))
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A bow tie whose second and fourth sides cross.
+    ''' </summary>
+    Public Shared ReadOnly Property SelfIntersecting As Polyline
+        Get
+            Return New Polyline(True, New Point(0, 0), New Point(10, 10), New Point(10, 0), New Point(0, 10))
+        End Get
+    End Property
+End Class
+End Namespace
