@@ -81,6 +81,11 @@ Public Class Style
         Index = TocEntryLevel1
 
         Custom = 100
+        ''' <summary>Other names the reports use: a heading, a third-level caption, an anchor (bookmark) line, a table title.</summary>
+        Heading = Heading1
+        Caption3 = Heading3
+        Anchor = Heading3
+        Table = TableHeader
     End Enum
 
     Public Enum HorizontalAlignments
@@ -99,6 +104,8 @@ Public Class Style
         Top = 1
         Middle
         Bottom
+        ''' <summary>Centred on the cell's contents.</summary>
+        CellContents = Middle
     End Enum
 
     Public ReadOnly Property Name() As String

@@ -129,12 +129,13 @@ Public Class Utils
         Dim path As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
 
         Dim possibleLocations As List(Of String) = New List(Of String)
+        name = name.Replace("\"c, IO.Path.DirectorySeparatorChar)
         possibleLocations.Add(IO.Path.Combine(path, name)) '..\..\..\bin\INEd\<file or Pictures\file>
-        possibleLocations.Add(IO.Path.Combine(path, String.Format("Pictures\{0}", name))) '..\..\..\bin\INEd\Pictures\file
+        possibleLocations.Add(IO.Path.Combine(path, "Pictures", name)) '..\..\..\bin\INEd\Pictures\file
 
-        possibleLocations.Add(IO.Path.Combine(path, String.Format("Pictures\Common\{0}", name)))
-        possibleLocations.Add(IO.Path.Combine(path, String.Format("Pictures\Accessories\{0}", name)))
-        possibleLocations.Add(IO.Path.Combine(path, String.Format("Pictures\Products\{0}", name)))
+        possibleLocations.Add(IO.Path.Combine(path, "Pictures", "Common", name))
+        possibleLocations.Add(IO.Path.Combine(path, "Pictures", "Accessories", name))
+        possibleLocations.Add(IO.Path.Combine(path, "Pictures", "Products", name))
 
         ' The first existing path wins, in the order added. A file beside the assembly therefore
         ' hides one of the same name under Pictures.

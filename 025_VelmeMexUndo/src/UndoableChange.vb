@@ -17,6 +17,17 @@ Imports VelmeMex.TSystem.ComponentModel
         AddObject
         DeleteObject
         ChangePropertyValue
+        ''' <summary>Other names the callers use: an object added to a list.</summary>
+        Addition = AddObject
+        AddToList = AddObject
+        AddChange = AddObject
+        ''' <summary>An object removed from a list.</summary>
+        Deletion = DeleteObject
+        Remove = DeleteObject
+        ''' <summary>A property value changed.</summary>
+        Modify = ChangePropertyValue
+        [Property] = ChangePropertyValue
+        PropertyChange = ChangePropertyValue
     End Enum
 
     Private _ChangeType As ChangeTypes

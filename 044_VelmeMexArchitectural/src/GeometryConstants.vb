@@ -8,6 +8,9 @@ Public Module GeometryConstants
     ''' <summary>A right angle in radians.</summary>
     Public Const HalfPi As Double = System.Math.PI / 2
 
+    ''' <summary>π: with Polar, IPI * 1.5 points straight down (270°).</summary>
+    Public Const IPI As Double = System.Math.PI
+
     ''' <summary>
     ''' Degrees to radians (see Geometry.Angle.DToR): DToR(90) or (90.0).DToR.
     ''' </summary>

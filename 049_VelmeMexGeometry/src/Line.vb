@@ -22,6 +22,9 @@ Public Class Line
         Left
         Right
         Both
+        ''' <summary>For a line drawn left to right: below it is its right side, above it its left.</summary>
+        Bottom = Right
+        Top = Left
     End Enum
 
     Public Enum IntersectionType
@@ -33,6 +36,11 @@ Public Class Line
         LimitedToArgument = ExtendThis
         ''' <summary>Anywhere along both lines, extended.</summary>
         all = ExtendBoth
+        ''' <summary>Other names: infinite lines (line x line) extend both; segments crossing both, or overlapping, extend neither.</summary>
+        Infinite = ExtendBoth
+        LinexLine = ExtendBoth
+        CrossingBoth = NoExtend
+        OverLap = NoExtend
     End Enum
 
     Public Enum FatteningDirection

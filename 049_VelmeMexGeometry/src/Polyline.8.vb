@@ -32,6 +32,10 @@ Partial Public Class Polyline
         OpenedByVertexes = Open
         ''' <summary>Closed and filled: closed, the fill is the caller's.</summary>
         ClosedFill = Closed
+        ''' <summary>Other names: the polyline's own flag (also for a fitted curve); closed by geometry.</summary>
+        FromPolyline = LeaveAsIs
+        FitCurve = LeaveAsIs
+        _ClosedGeometric = Closed
     End Enum
 
 End Class

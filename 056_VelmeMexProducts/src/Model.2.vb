@@ -52,6 +52,10 @@ Public Enum Domain
     ''' Specifies that the component belongs to piping domain.
     ''' </summary>
     Piping
+    ''' <summary>Other domains the piping tools name: water supply (hydraulics) is plumbing, cooling is air conditioning; drainage has its own.</summary>
+    Hydraulics = Plumbing
+    Cooling = AirConditioning
+    Drainage = 10
 End Enum
 
 ''' <summary>
@@ -233,6 +237,22 @@ Public Enum Categories
     ''' </summary>
     <Attributes.Domain(Domain.Common)> PipeAccessories = 10001
 
+    ''' <summary>Other names the piping code uses for the categories above.</summary>
+    RigidPipe = RigidPipes
+    PipeRigid = RigidPipes
+    PipeTables = RigidPipes
+    FlexiblePipe = FlexiblePipes
+    PipeFlexible = FlexiblePipes
+    PipeFlexTables = FlexiblePipes
+    DrainagePipe = DrainagePipes
+    PipeDrainage = DrainagePipes
+    PipeDrainageTables = DrainagePipes
+    FlexibleDuct = FlexibleDucts
+    PipeHose = FlexibleDucts
+    Accessories = PipeAccessories
+    AccessoriesProductsCategory = PipeAccessories
+    PipeAccessory = PipeAccessories
+    Pumps = CirculatorPumps
 End Enum
 
 Namespace Pricing

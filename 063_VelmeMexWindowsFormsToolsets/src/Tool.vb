@@ -89,6 +89,8 @@ Public MustInherit Class Tool
     Public Enum ToolType
         Button = 1
         PopupMenu = 2
+        ''' <summary>A button that shows or hides something each time it is clicked.</summary>
+        VisibleToggle = Button
     End Enum
 
     Public Enum ToolSize

@@ -55,6 +55,16 @@ Partial Public Class PropertiesGrid
 		''' SetProperties treats Undefined as "leave the editor type unchanged".
 		''' </summary>
 		Undefined = 20
+	    ''' <summary>Other names the piping tools use for the editors above.</summary>
+	    Numeric = NumericUpDown
+	    Offset = NumericUpDown
+	    ComboWithText = Combobox
+	    ComboBoxEdit = Combobox
+	    ExtendedList = ObjectList
+	    Expandable = SubObject
+	    MultiPartEdit = SubObject
+	    ButtonEdit = EditorButton
+	    ButtonEditor = EditorButton
 	End Enum
 
 	''' <summary>

@@ -88,6 +88,12 @@ namespace VectorDraw.Professional.Control
 {
     public partial class VectorDrawBaseControl
     {
+        /// <summary>ActionEnd of the control's document; the sender is the document.</summary>
+        public event VectorDraw.Professional.vdObjects.ActionEndEventHandler ActionEnd
+        {
+            add { if (ActiveDocument != null) ActiveDocument.ActionEnd += value; }
+            remove { if (ActiveDocument != null) ActiveDocument.ActionEnd -= value; }
+        }
         public bool EnableAutoGripOn { get; set; } = true;
         public bool DisableVdrawDxf { get; set; }
     }
@@ -557,6 +563,9 @@ namespace VectorDraw.Professional.vdFigures
         public vdInfinityLine(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
         public gPoint BasePoint { get; set; } = new gPoint();
         public Vector Direction { get; set; } = new Vector(1, 0, 0);
+        /// <summary>Whether the line runs endless both ways from BasePoint, or one way along Direction (a ray).</summary>
+        public enum InfinityTypes { TwoWay = 0, Ray = 1 }
+        public InfinityTypes InfinityType { get; set; } = InfinityTypes.TwoWay;
         public override gPoints GetDefinitionPoints() { return new gPoints { new gPoint(BasePoint) }; }
     }
 }

@@ -74,6 +74,8 @@ namespace VectorDraw.Professional.Control
 namespace vdControls
 {
     /// <summary>The framed drawing control: a plain UserControl holding a VectorDrawBaseControl.</summary>
+    public delegate void ChangeCoordEventHandler(short stype, double x, double y, double z, ref string NewString);
+
     public partial class vdFramedControl : UserControl
     {
         private readonly VectorDraw.Professional.Control.VectorDrawBaseControl _base;
@@ -86,6 +88,17 @@ namespace vdControls
 
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
         public VectorDraw.Professional.Control.VectorDrawBaseControl BaseControl { get { return _base; } }
+
+        /// <summary>Raised when the cursor's drawing coordinates change; NewString is the text shown for them, which a handler may change.</summary>
+        public event ChangeCoordEventHandler ChangeCoord;
+
+        /// <summary>Raises ChangeCoord for the point, with its text as "x, y, z" (3 decimals); returns the text a handler left.</summary>
+        public string RaiseChangeCoord(short stype, double x, double y, double z)
+        {
+            string text = string.Format(System.Globalization.CultureInfo.CurrentCulture, "{0:N3}, {1:N3}, {2:N3}", x, y, z);
+            ChangeCoord?.Invoke(stype, x, y, z, ref text);
+            return text;
+        }
 
         [Browsable(false)]
         public vdDocument ActiveDocument { get { return _base.ActiveDocument; } }

@@ -41,6 +41,57 @@ namespace vdxFcnv
 {
     public static class ConversionUtilities
     {
+        private static readonly System.Text.RegularExpressions.Regex PdfPage = new System.Text.RegularExpressions.Regex(@"/Type\s*/Page(?![a-zA-Z])");
+        private static readonly System.Text.RegularExpressions.Regex PdfMediaBox = new System.Text.RegularExpressions.Regex(@"/MediaBox\s*\[\s*([-0-9.]+)\s+([-0-9.]+)\s+([-0-9.]+)\s+([-0-9.]+)\s*\]");
+
+        private static string ReadPdfText(string fileName)
+        {
+            if (string.IsNullOrEmpty(fileName) || !File.Exists(fileName)) return null;
+            try { return System.Text.Encoding.GetEncoding("ISO-8859-1").GetString(File.ReadAllBytes(fileName)); }
+            catch (IOException) { return null; }
+            catch (UnauthorizedAccessException) { return null; }
+        }
+
+        /// <summary>The number of pages of the PDF file (its /Type /Page objects); 0 when it cannot be read.</summary>
+        public static int PDFGetPageCount(vdDocument doc, string fileName)
+        {
+            string text = ReadPdfText(fileName);
+            return text == null ? 0 : PdfPage.Matches(text).Count;
+        }
+
+        /// <summary>
+        /// Imports a page (0-based) of the PDF file into the document's model. The stand-in engine
+        /// does not convert a page's contents into figures: it draws the page's frame (its MediaBox,
+        /// in PDF points) as a closed polyline. 0 on success, 1 when the file cannot be read, 2 for
+        /// a page it does not have.
+        /// </summary>
+        public static int openpdf(vdDocument doc, string fileName, int pageIndex)
+        {
+            string text = ReadPdfText(fileName);
+            if (doc == null || text == null) return 1;
+            int pages = PdfPage.Matches(text).Count;
+            if (pageIndex < 0 || pageIndex >= Math.Max(1, pages)) return 2;
+            var boxes = PdfMediaBox.Matches(text);
+            double x0 = 0, y0 = 0, x1 = 595, y1 = 842;
+            if (boxes.Count > 0)
+            {
+                var m = boxes[boxes.Count == pages ? pageIndex : 0];
+                var inv = System.Globalization.CultureInfo.InvariantCulture;
+                double.TryParse(m.Groups[1].Value, System.Globalization.NumberStyles.Float, inv, out x0);
+                double.TryParse(m.Groups[2].Value, System.Globalization.NumberStyles.Float, inv, out y0);
+                double.TryParse(m.Groups[3].Value, System.Globalization.NumberStyles.Float, inv, out x1);
+                double.TryParse(m.Groups[4].Value, System.Globalization.NumberStyles.Float, inv, out y1);
+            }
+            var frame = new VectorDraw.Professional.vdFigures.vdPolyline(doc);
+            frame.VertexList.Add(new gPoint(x0, y0));
+            frame.VertexList.Add(new gPoint(x1, y0));
+            frame.VertexList.Add(new gPoint(x1, y1));
+            frame.VertexList.Add(new gPoint(x0, y1));
+            frame.Flag = VectorDraw.Professional.Constants.VdConstPlineFlag.PlFlagCLOSE;
+            doc.Model.Entities.AddItem(frame);
+            return 0;
+        }
+
         /// <summary>Reads the drawing file into the document; false when it cannot be read.</summary>
         public static bool OpenDwg(vdDocument doc, string fileName)
         {
@@ -288,7 +339,7 @@ namespace VectorDraw.Professional.vdObjects
         public bool SaveAs(string fileName, object options, string format) { return SaveAs(fileName); }
 
         /// <summary>The document written to a stream, positioned at its start.</summary>
-        public MemoryStream ToStream(bool compressed)
+        public MemoryStream ToStream(bool compressed = false)
         {
             string temp = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".vdml");
             string keep = FileName;
@@ -302,7 +353,7 @@ namespace VectorDraw.Professional.vdObjects
         }
 
         /// <summary>Reads a document written by ToStream; false when the stream is not a drawing.</summary>
-        public bool LoadFromMemory(MemoryStream stream, bool compressed)
+        public bool LoadFromMemory(MemoryStream stream, bool compressed = false)
         {
             if (stream == null) return false;
             string temp = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".vdml");
@@ -323,6 +374,9 @@ namespace VectorDraw.Professional.vdObjects
         public Matrix World2ViewMatrix
         {
             get { var m = new Matrix(); m.TranslateMatrix(-ViewCenter.x, -ViewCenter.y, -ViewCenter.z); return m; }
+            // The layout keeps no view rotation: a view given by its matrix keeps the point that
+            // the matrix takes to the view origin as the new view centre.
+            set { if (value == null) return; var inv = value.GetInvertion(); ViewCenter = new gPoint(inv.A03, inv.A13, inv.A23); }
         }
 
         /// <summary>Draws the figures inside the box (view coordinates) into a width x height area of g.</summary>

@@ -552,6 +552,8 @@ namespace VectorDraw.Professional.vdFigures
     {
         public vdRect() { }
         public vdRect(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
+        public vdRect(vdDocument doc, gPoint insertionPoint, double width, double height, double rotation) : this(doc)
+        { InsertionPoint = new gPoint(insertionPoint); Width = width; Height = height; Rotation = rotation; }
         public gPoint InsertionPoint { get; set; } = new gPoint();
         public double Width { get; set; }
         public double Height { get; set; }
@@ -723,9 +725,9 @@ namespace VectorDraw.Professional.vdPrimaries
 
 namespace VectorDraw.Professional.vdPrimaries
 {
-    /// <summary>The image file behind vdImage figures.</summary>
+    /// <summary>The image file behind vdImage figures. It may be kept among a layout's figures, where it draws nothing itself.</summary>
     [Serializable]
-    public partial class vdImageDef : vdPrimary
+    public partial class vdImageDef : vdFigure
     {
         public vdImageDef() { }
         public vdImageDef(vdDocument doc) { SetUnRegisterDocument(doc); }

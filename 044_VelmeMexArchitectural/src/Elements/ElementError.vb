@@ -10,6 +10,15 @@ Public Class ElementError
     Public ReadOnly Property Message As String
     Public ReadOnly Property Point As Point
 
+    ''' <summary>
+    ''' The message shown next to the mark in the plan (the same as Message).
+    ''' </summary>
+    Public ReadOnly Property ErrorMessage As String
+        Get
+            Return Message
+        End Get
+    End Property
+
     Public Sub New(element As Element, message As String, point As Point)
         Me.Element = element
         Me.Message = message

@@ -204,12 +204,31 @@ Public Class aPoint
         UnderfloorCircuitPipeEntryPoint = 2505
 
 
+        ''' <summary>Points of the piping elements, their tags and legends.</summary>
+        Pipe = 2601
+        PIPE_CONNECTION = 2602
+        CriticalPipe = 2603
+        OnConnectionPipe = 2604
+        CenterOfFlexiblePipe = 2605
+        ConnectionPoint = 2606
+        Pump = 2610
+        Pump_HVAC = 2611
+        GripPoint = 2620
+        LineSegmentGrip = 2621
+        BulgeGrip = 2622
+        HorizontalExtremities = 2623
+        VerticalExtremities = 2624
+        TagText = 2630
+        TextInsertion = 2631
+        LabelRelativeTextInputPoint = 2632
+        Legend = 2640
+        LegendPoint = 2641
     End Enum
     ''' <summary>
     ''' Returns Nothing for an empty list or when no point lies strictly closer than offset. On
     ''' equal distances the earlier point is kept.
     ''' </summary>
-    Shared Function GetClosest(Points As IList(Of aPoint), point As aPoint, offset As Double) As aPoint
+    Overloads Shared Function GetClosest(Points As IList(Of aPoint), point As aPoint, offset As Double) As aPoint
         Dim dist As Double = 99999999.0
         Dim nearest As aPoint = Nothing
         For Each p As aPoint In Points

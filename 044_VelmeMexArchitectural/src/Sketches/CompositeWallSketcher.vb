@@ -69,7 +69,7 @@ Public Class CompositeWallSketcher
                                         point As Point, text As String, color As Color, Optional rotation As Double = 0,
                                         Optional textColor As Color = Nothing) As vdFigure()
         Dim pl = (New Global.VelmeMex.Geometry.Rectangle(point, width, length)).ToPolyline
-        Dim pface = GetPolyfaceFromBase(document, pl, height, color)
+        Dim pface = CommonShapes.GetPolyfaceFromBase(document, pl, height, color)
 
         Dim t = New vdText(document, text, New gPoint(0, 0), 0.1) With {.HorJustify = 6, .VerJustify = 100}
         ' A default Color leaves the text pen unchanged.

@@ -438,7 +438,7 @@ Namespace Sketches
 
 		End Sub
 
-		Public Shared Sub AddConstructionTypeCrossSection(Document As vdObjects.vdDocument, units As Architectural.Units, ConType As Elements.ConstructionType,
+		Public Shared Sub AddConstructionTypeCrossSection(Document As vdObjects.vdDocument, units As Global.VelmeMex.Units, ConType As Elements.ConstructionType,
 														   AddTextDescriptions As Boolean, Optional w As Double = 0.1)
 
 			Dim Unit_ThermalTransmittance_Description As String = units.GetUnitDescription(units.Unit_ThermalTransmittance, False)
@@ -1047,7 +1047,7 @@ Namespace Sketches
 		Private Shared Function GetRollBoxFigures(document As vdObjects.vdDocument, mat As Matrix,
 												   openingType As Elements.OpeningType, color As Color) As vdPrimaries.vdFigure()
 
-			If openingType.ExteriorSheet <> Elements.OpeningType.ExteriorSheetType.WithRollBoxAndUnusedSheets Then Return New List(Of vdPrimaries.vdFigure).ToArray
+			If openingType.ExteriorSheet <> Elements.OpeningType.ExteriorSheetType.WithRollBoxAndUnusedSheets Then Return (New List(Of vdPrimaries.vdFigure)).ToArray
 
 			Dim clipLine As Line = GetClipLine(openingType)
 			' The roll box is the full-width strip on top of the opening, trimmed by the clip line
@@ -1084,7 +1084,7 @@ Namespace Sketches
 		Private Shared Function GetSheetFigures(document As vdObjects.vdDocument, mat As Matrix,
 												 openingType As Elements.OpeningType, color As Color) As vdPrimaries.vdFigure()
 
-			If openingType.ExteriorSheet = Elements.OpeningType.ExteriorSheetType.None Then Return New List(Of vdPrimaries.vdFigure).ToArray
+			If openingType.ExteriorSheet = Elements.OpeningType.ExteriorSheetType.None Then Return (New List(Of vdPrimaries.vdFigure)).ToArray
 
 			Dim SheetSingleHeight As Double = 0.03
 
@@ -1123,11 +1123,11 @@ Namespace Sketches
 		''' <summary>
 		''' add planimetry at X,Y axis
 		''' </summary>
-		Public Shared Sub AddOpeningType2D(document As vdObjects.vdDocument, openType As Elements.OpeningType, units As Architectural.Units,
+		Public Shared Sub AddOpeningType2D(document As vdObjects.vdDocument, openType As Elements.OpeningType, units As Global.VelmeMex.Units,
 											Optional W As Double = 0, Optional H As Double = 0, Optional Uw As Double = 0)
 
 			' When no Units is given, a new default Units instance supplies the unit labels.
-			If units Is Nothing Then units = New Architectural.Units
+			If units Is Nothing Then units = New Global.VelmeMex.Units
 			Dim Unit_ThermalTransmittance_Description As String = units.GetUnitDescription(units.Unit_ThermalTransmittance, False)
 			Dim Unit_LinearThermalTransmittance_Description As String = units.GetUnitDescription(units.Unit_LinearThermalTransmittance, False)
 			Dim Unit_Area_Description As String = units.GetUnitDescription(units.Unit_Area, False)

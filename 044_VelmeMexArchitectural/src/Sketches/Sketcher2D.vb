@@ -33,6 +33,9 @@ Namespace Sketches
         Public Enum SetDrawOrderMethod
             ToAllFigures
             OnlyToFiguresWithBlankLabel
+            ''' <summary>Other names: every figure gets the draw order, replacing (overwriting) the one it had.</summary>
+            Replace = ToAllFigures
+            Overwrite = ToAllFigures
         End Enum
 
         ''' <summary>
@@ -437,6 +440,15 @@ Namespace Sketches
             Normal = 1
             Pale = 2
             Preview = 3
+            ''' <summary>Further kinds of sketch the piping elements draw.</summary>
+            Full = 10
+            Past = 11
+            Others = 12
+            ShadowOrMarking = 13
+            Selection = 14
+            Template = 15
+            BothProjections = 16
+            BackgroundFloor = 17
         End Enum
 
         ''' <summary>

@@ -12,6 +12,8 @@ Namespace Snaps
     Public Enum Options
       IfNoPointSnaps_ReturnNothing
       IfNoPointSnaps_ReturnUnsnappedPoint
+        ''' <summary>The standard option: with no point snap the point is returned as it is.</summary>
+        Standard = IfNoPointSnaps_ReturnUnsnappedPoint
     End Enum
 
     ''' <summary>

@@ -12,7 +12,7 @@ Namespace SurfaceDiscovery
     ''' places thermal bridges on the final surfaces. Cancel sets a flag that each step checks
     ''' before working.
     ''' </summary>
-    Public Class RoomSurfaceDiscoverer : Inherits ProgressReporter : Implements Cancellable
+    Public Class RoomSurfaceDiscoverer : Implements ProgressReporter, Cancellable
         Private building As Building
 
         Public firstPassSurfaces, finalSurfaces As List(Of Surface)
@@ -24,8 +24,8 @@ Namespace SurfaceDiscovery
         Private debugSurfaceRoomName As String = ""
 
         Public Settings As DiscoverySettings = DiscoverySettings.LoadFromDisk()
-        Public Event ProgressChanged As ProgressChangedEventHandler
-        Public Event ExceptionThrown As EventHandler(Of Exception)
+        Public Event ProgressChanged As ProgressChangedEventHandler Implements ProgressReporter.ProgressChanged
+        Public Event ExceptionThrown As EventHandler(Of Exception) Implements ProgressReporter.ExceptionThrown
 
         Private cancelPending As Boolean = False
 
@@ -499,7 +499,7 @@ Namespace SurfaceDiscovery
             Dim bottomZ As Double = wall.AbsoluteBottom + wall.GroundPercentage / 100 * wall.Height
             Dim surfaceHeight As Double = (100 - wall.GroundPercentage - wall.ConcretePercentage) / 100 * wall.Height
             Dim topZ As Double = bottomZ + surfaceHeight
-            Dim polyline = Polyline.GetFaceFromBaseLine(surfaceBaseLine.WithZ(0), bottomZ, topZ)
+            Dim polyline = Geometry.Polyline.GetFaceFromBaseLine(surfaceBaseLine.WithZ(0), bottomZ, topZ)
             Return polyline
         End Function
 
@@ -926,7 +926,7 @@ Namespace SurfaceDiscovery
         ''' search runs again until no pair is left.
         ''' </summary>
         Private Function MergeOtherElementSurfaces(surfaces As List(Of Surface)) As IEnumerable(Of Surface)
-            Dim sourceTargetPair As Tuple(Of Surface, Surface) = GetSurfaceThatCanBeMerged(surfaces)
+            Dim sourceTargetPair As System.Tuple(Of Surface, Surface) = GetSurfaceThatCanBeMerged(surfaces)
             While sourceTargetPair IsNot Nothing
                 surfaces.Remove(sourceTargetPair.Item1)
                 sourceTargetPair.Item2.Merge(sourceTargetPair.Item1)
@@ -936,7 +936,7 @@ Namespace SurfaceDiscovery
             Return surfaces
         End Function
 
-        Private Function GetSurfaceThatCanBeMerged(surfaces As List(Of Surface)) As Tuple(Of Surface, Surface)
+        Private Function GetSurfaceThatCanBeMerged(surfaces As List(Of Surface)) As System.Tuple(Of Surface, Surface)
             ' Columns can never take in a merged surface.
             Dim mergeableSources = From m In surfaces Where m.ContactType <> SurfaceContactType.ToArchElement AndAlso m.TiltType = SurfaceTiltType.Vertical AndAlso Not TypeOf m.Element Is Column
             Dim sourcesToBeMergedWith = (From s In surfaces Where s.ContactType = SurfaceContactType.ToArchElement AndAlso s.TiltType = SurfaceTiltType.Vertical)

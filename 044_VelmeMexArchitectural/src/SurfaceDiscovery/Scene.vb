@@ -44,7 +44,7 @@ Public Class Scene
     End Sub
     Public Function ToDocSection(document As VelmeMex.Documents.Document) As Section
         Dim ret As New Section("Scene", Section.PageOrientations.Portrait, Section.PaperSizes.A4, -1)
-        ret.Content.Add(New Paragraph(Name, document.GetStyle(VelmeMex.Documents.Style.StyleType.Heading1), Style.HorizontalAlignments.NotSet))
+        ret.Content.Add(New Paragraph(Name, document.GetStyle(VelmeMex.Documents.Style.StyleType.Heading1), Style.HorizontalAlignments.DoNotSet))
         ' This captures whatever is in the panel's 3D document at this point, so the scene must
         ' already be built.
         ret.Content.Add(New PDFPage(Me.GetBuilding3d(), New System.Drawing.SizeF(16.0!, 16.0!), 1, 0.0!))
@@ -59,7 +59,7 @@ Public Class Scene
         Return ret
     End Function
     Private Function GetBuilding3d() As String
-        pnl.SetViewType3D(VelmeMex.Drawings.ViewTypes3D.SE_Iso)
+        pnl.SetViewType3D(VelmeMex.Drawings.ViewTypes3D.Render)
         SetCameraPosition(pnl.Doc3d)
 
         Dim northAngle = New NorthAngle(New VelmeMex.Geometry.Point(10, 10), 1, bld.ActiveFloor)

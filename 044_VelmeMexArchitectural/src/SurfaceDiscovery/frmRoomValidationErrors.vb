@@ -46,7 +46,7 @@ Public Class frmRoomValidationErrors
         ' Clears the previous selection so only one room's drawing shows.
         Me.vd.ActiveDocument.Model.Entities.RemoveAll()
 
-        Dim roomFigures = err.Room.GetSketch(Me.vd.ActiveDocument, False, Sketches.Sketcher2D.SketchType.Normal, Nothing).Figures.ToArray
+        Dim roomFigures = err.Room.GetSketch(Me.vd.ActiveDocument, False, Sketches.Sketcher2D.SketchType.Normal, forFloor:=Nothing).Figures.ToArray
         Me.vd.ActiveDocument.Model.Entities.AddItems(roomFigures)
 
         Dim walls = Me.building.GetWalls(err.Room.Floor).Select(Function(w) w.GetSketch(Me.vd.ActiveDocument, False, Sketches.Sketcher2D.SketchType.Normal, Nothing))

@@ -89,7 +89,7 @@ Public Class frmSurfaceDebugger
         Next
 
         Dim northAngle As New NorthAngle(New Point(10, 10), 1, buildingModelPanel.ActiveFloorSketch.Floor)
-        Dim s As Sketches.Sketch = Sketcher2D.GetNorthAngleSketch(vd1.ActiveDocument, northAngle, False)
+        Dim s As Sketches.Sketch = Sketcher2D.GetNorthAngleSketch(vd1.ActiveDocument, northAngle, False, Applications.Application.Current.Language)
         vd1.ActiveDocument.Model.Entities.AddItems(s.Figures.ToArray())
     End Sub
 
@@ -131,7 +131,7 @@ Public Class frmSurfaceDebugger
         document.RenderMode = VectorDraw.Render.vdRender.Mode.ShadeEdge
         document.ActiveLayOut.BkColorEx = Color.White
         document.ZoomExtents()
-        Dim mp = GetEntitiesBoundingBox(document).MidPoint
+        Dim mp = Drawings.Document.GetEntitiesBoundingBox(document).MidPoint
         ' In VB, / is floating-point division, so -36 / 180 * Math.PI is about -0.628 rad. The eye
         ' sits 10 units from the midpoint at -36 degrees, then z is set to exactly 5, not offset
         ' from the midpoint's z.
@@ -211,9 +211,9 @@ Public Class frmSurfaceDebugger
         ' surface is emphasised per click.
         activeFirstPassSurfaceFigures.ToList().ForEach(Sub(f) vd2.ActiveDocument.Model.Entities.RemoveItem(f))
 
-        Dim p = s.OuterPolyline.ToVdPolyline(vd2.ActiveDocument, color:=Color.FromArgb(0, 255, 0),
-                                        lw:=VdConstLineWeight.vdLw_100,
-                                        lt:=""
+        Dim p = s.OuterPolyline.ToVdPolyline(vd2.ActiveDocument, PenColor:=Color.FromArgb(0, 255, 0),
+                                        LineWeight:=VdConstLineWeight.vdLw_100,
+                                        lineType:=""
         )
 
         activeFirstPassSurfaceFigures.Add(DirectCast(p, vdFigure))
@@ -227,9 +227,9 @@ Public Class frmSurfaceDebugger
 
         activeFinalSurfaceFigures.ToList().ForEach(Sub(f) vd3.ActiveDocument.Model.Entities.RemoveItem(f))
 
-        Dim p = s.OuterPolyline.ToVdPolyline(vd3.ActiveDocument, color:=Color.FromArgb(0, 255, 0),
-                                        lw:=VdConstLineWeight.vdLw_100,
-                                        lt:=""
+        Dim p = s.OuterPolyline.ToVdPolyline(vd3.ActiveDocument, PenColor:=Color.FromArgb(0, 255, 0),
+                                        LineWeight:=VdConstLineWeight.vdLw_100,
+                                        lineType:=""
         )
         activeFinalSurfaceFigures.Add(DirectCast(p, vdFigure))
         vd3.ActiveDocument.Model.Entities.Add(p)

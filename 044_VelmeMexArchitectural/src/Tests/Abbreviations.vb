@@ -176,29 +176,35 @@ Public Module Abbreviations
         VelmeMex.Tests.Abbreviations.frm.ClickRibbonTool(toolKey)
     End Sub
 
-    Public Sub ClickArrowTool()
+    Public Function ClickArrowTool() As ArrowTool
         ClickTool("Arrow")
-    End Sub
+        Return TryCast(pnl.ActiveTool, ArrowTool)
+    End Function
 
-    Public Sub ClickWallTool()
+    Public Function ClickWallTool() As WallTool
         ClickTool("Wall")
-    End Sub
+        Return TryCast(pnl.ActiveTool, WallTool)
+    End Function
 
-    Public Sub ClickWindowTool()
+    Public Function ClickWindowTool() As WindowTool
         ClickTool("Window")
-    End Sub
+        Return TryCast(pnl.ActiveTool, WindowTool)
+    End Function
 
-    Public Sub ClickDoorTool()
+    Public Function ClickDoorTool() As DoorTool
         ClickTool("Door")
-    End Sub
+        Return TryCast(pnl.ActiveTool, DoorTool)
+    End Function
 
-    Public Sub ClickRoomTool()
+    Public Function ClickRoomTool() As RoomTool
         ClickTool("Room")
-    End Sub
+        Return TryCast(pnl.ActiveTool, RoomTool)
+    End Function
 
-    Public Sub ClickBeamTool()
+    Public Function ClickBeamTool() As Tools.Beams.BeamTool
         ClickTool("Beam")
-    End Sub
+        Return TryCast(pnl.ActiveTool, Tools.Beams.BeamTool)
+    End Function
 
     ''' <summary>
     ''' Starts the slab tool. With a construction type, that type is picked in the tool's gallery.
@@ -225,13 +231,13 @@ Public Module Abbreviations
     ''' <summary>
     ''' Starts the column tool. With snapToWalls, the "snap to walls and slabs" button is set to it.
     ''' </summary>
-    Public Function ClickColumnTool(Optional snapToWalls As Boolean? = Nothing) As Columns.ColumnTool
+    Public Function ClickColumnTool(Optional snapToWalls As Boolean? = Nothing) As Tools.Columns.ColumnTool
         ClickTool("Column")
         If snapToWalls.HasValue AndAlso
            VelmeMex.Tests.Abbreviations.GetRibbonStateButtonValue("ColumnSnapWall") <> snapToWalls.Value Then
             VelmeMex.Tests.Abbreviations.ClickRibbonButton("ColumnSnapWall")
         End If
-        Return TryCast(pnl.ActiveTool, Columns.ColumnTool)
+        Return TryCast(pnl.ActiveTool, Tools.Columns.ColumnTool)
     End Function
 
     Public Sub ClickRoofTool(type As RoofType, state As RoofState)
@@ -401,7 +407,7 @@ Public Module Abbreviations
 #Region "Asserts"
 
     Public Sub AssertDoublesAreEqual(expected As Double, actual As Double, delta As Double)
-        Assert.AreEqual(expected, actual, delta)
+        Util.AssertDoublesAreEqual(expected, actual, delta)
     End Sub
 
 #End Region

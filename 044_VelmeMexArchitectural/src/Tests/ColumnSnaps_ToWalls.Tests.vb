@@ -106,11 +106,11 @@ Namespace Tests
     Click(5, 0)
     Click(5, 5)
     ClickFinishContextMenuItem()
-    Dim V1 = bld.Elements.OfType(Of Wall).Sum(Function(w) w.LeftLength)
+    Dim V1 = bld.Elements.OfType(Of Wall).Sum(Function(w) w.LeftLine.Length)
     ClickColumnTool(true)
     Dim pt As New Point(5.1, -0.2)
     Click(pt)
-    Dim V2 = bld.Elements.OfType(Of Wall).Sum(Function(w) w.LeftLength)
+    Dim V2 = bld.Elements.OfType(Of Wall).Sum(Function(w) w.LeftLine.Length)
     ' The two drawn legs are 5 units each. After a column is placed at the outer corner, the
     ' left-side lengths must still add up to more than 9.5.
     Assert.IsTrue(V2 > 9.5)
@@ -146,7 +146,7 @@ Namespace Tests
 
   Private Function GetLinePoints_MidAndCloseToEdges() As List(Of Point)
     Dim w = bld.Elements.OfType(Of Wall).First
-    Dim l As Line = w.ToPointSideLine
+    Dim l As Line = w.ToSideLine
     Dim fi As Point = l.MidPoint
     Dim LineMidPoints As New List(Of Point)({fi})
     ' Each point lies 0.01 short of half the wall thickness from the midpoint. For example, a

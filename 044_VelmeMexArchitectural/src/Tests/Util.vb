@@ -9,5 +9,12 @@ Public Class Util
     ''' point while it is set.
     ''' </summary>
     Public Shared Property MustSimulateViewAction As Boolean = False
+
+    ''' <summary>
+    ''' Fails unless the two values differ by at most delta.
+    ''' </summary>
+    Public Shared Sub AssertDoublesAreEqual(expected As Double, actual As Double, delta As Double)
+        Microsoft.VisualStudio.TestTools.UnitTesting.Assert.AreEqual(expected, actual, delta)
+    End Sub
 End Class
 End Namespace

@@ -112,7 +112,7 @@ Public Class ActionDrawResult
     End Function
 
 
-    Public TooltipDisplayProperties As ToolTipDisplayProps
+    Public TooltipDisplayProperties As vdToolTipDispProps
 
     Public Point As Point
 

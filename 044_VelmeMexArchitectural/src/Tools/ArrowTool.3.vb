@@ -210,7 +210,7 @@ Partial Public Class ArrowTool
 
             Case "rotate"
                 If Not CanModify(_Strings.LocalizedString("SelectionCannotBeRotated")) Then Exit Sub
-                Dim receive As New Action(Of RotationParameters)(AddressOf rot)
+                Dim receive As New Action(Of RotationParameters)(AddressOf RotateSelection)
                 ' This matches the move callback, except that the point type is not stored.
                 Dim pointRequested As New Action(Of String, IPointInputAcceptor)(Sub(pointType As String, pointAcceptor As IPointInputAcceptor)
                                                                                      If pointAcceptor Is Nothing Then

@@ -465,7 +465,7 @@ Partial Public Class ArrowTool
     Private Function HaveDataForPaste() As Boolean
         Try
             ' Only data stored under the "ArchEls" format counts as pasteable.
-            Return Util.ClipboardContainsData("ArchEls")
+            Return WindowsForms.Util.ClipboardContainsData("ArchEls")
         Catch ex As Exception
             Return False
         End Try

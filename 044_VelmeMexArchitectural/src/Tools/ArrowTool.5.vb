@@ -81,7 +81,7 @@ Namespace Tools
                     Next
 
                     If KeepList.Count > 0 Then
-                        Dim deleteCommand = GetDeleteElementsCommand(_Building, KeepList)
+                        Dim deleteCommand = Generic.GetDeleteElementsCommand(_Building, KeepList)
                         ' Follow-on changes for the deletion are appended to the same command, so
                         ' a single undo restores everything.
                         Dim extraChanges = _ExtraTools.GetDeleteExtraChanges(deleteCommand.Changes).ToList

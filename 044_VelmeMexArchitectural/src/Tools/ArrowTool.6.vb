@@ -30,7 +30,7 @@ Partial Public Class ArrowTool
 
             tooltip += _Strings.LocalizedString("ShiftClick")
             Return tooltip
-        ElseIf pt.TopMostElement IsNot Nothing AndAlso UI.ModelSettings.Instance.Tooltip Then
+        ElseIf pt.TopMostElement IsNot Nothing AndAlso ModelSettings.Instance.Tooltip Then
             Return pt.TopMostElement.Description(Applications.Application.Current.Language)
         End If
 

@@ -310,7 +310,7 @@ Namespace Tools
             If _Building.ActiveFloor.Selection.Count = 0 Then
                 Return False
             Else
-                For Each element In _Building.ActiveFloor.Selection
+                For Each element As Element In _Building.ActiveFloor.Selection
                     If TypeOf element Is Elements.NorthAngle Then
                     Else
                         Return True
@@ -323,7 +323,7 @@ Namespace Tools
 
             ' Each selected element contributes its own list of common property keys.
             Dim ToolsLists As New List(Of List(Of String))
-            For Each element In _Building.ActiveFloor.Selection
+            For Each element As Element In _Building.ActiveFloor.Selection
                 ToolsLists.Add(element.CommonProperties)
             Next
             ' commonToolKeys holds only the keys found in every element's list, so one element

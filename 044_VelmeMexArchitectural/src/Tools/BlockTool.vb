@@ -230,7 +230,7 @@ Public Class BlockTool
    End Function
 
    Protected Overridable Function GetBlockFiles() As FileInfo()
-      EnsureDirExists(UserBlocksFolder)
+      System.IO.Directory.CreateDirectory(UserBlocksFolder)
       Return New DirectoryInfo(UserBlocksFolder).GetFiles("*.archblock")
    End Function
 

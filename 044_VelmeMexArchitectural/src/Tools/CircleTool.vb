@@ -169,7 +169,7 @@ Namespace Tools
       pd.ComboBoxStyle = ComboBoxStyle.DropDownList
       pd.ComboBoxItems.Clear()
       'fills the items of the combo using line types and images
-      For Each item In Drawings.General.LineTypesImages("SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0")
+      For Each item In Drawings.General.LineTypesImages({"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
         pd.ComboBoxItems.Add(New WindowsForms.XComboItem(item.Key, item.Key, item.Value))
       Next
       pd = Nothing

@@ -21,7 +21,7 @@ Namespace Tools
         End Sub
 
         Public Function GetUpdateColumnsChanges() As UndoableChange()
-            If roof.HasBase Then Return New List(Of UndoableChange).ToArray()
+            If roof.HasBase Then Return (New List(Of UndoableChange)).ToArray()
             Dim columnsToUpdate As Column() = GetColumnsToUpdate()
             ' ToArray runs every iterator before any change is done, so each TopBeforeRoof copy
             ' holds the top as it was before this roof.

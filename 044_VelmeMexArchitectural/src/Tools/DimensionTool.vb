@@ -322,7 +322,7 @@ Class DimensionTool
         If Not swnOrthoBaseLine.IsOnTheLeft(_Points(2)) Then swnDistance = -swnDistance
 
         ' This is 0.1 m in the building's length unit, e.g. 10 when the unit is centimetres.
-        Dim swnArrowLength As Double = UnitConverter.Convert(0.1, UnitConverter.LengthUnits.Meter, _Building.LengthUnit)
+        Dim swnArrowLength As Double = UnitConverter.Convert(0.1, Global.VelmeMex.Units.Length.meter, _Building.LengthUnit)
 
         ' The name suffix is the current number of Dimension elements plus one. With 4 existing
         ' dimensions, the new one gets the localized prefix followed by 5.
@@ -661,8 +661,8 @@ Class DimensionTool
         Dim RetVal As New List(Of vdFigure)
 
 
-        Dim ArrowLength As Double = UnitConverter.Convert(0.2, UnitConverter.LengthUnits.Meter, Building.LengthUnit)
-        Dim NewTextHeight As Double = UnitConverter.Convert(0.1, UnitConverter.LengthUnits.Meter, Building.LengthUnit)
+        Dim ArrowLength As Double = UnitConverter.Convert(0.2, Global.VelmeMex.Units.Length.meter, Building.LengthUnit)
+        Dim NewTextHeight As Double = UnitConverter.Convert(0.1, Global.VelmeMex.Units.Length.meter, Building.LengthUnit)
 
         ' Without p3, the 0.2 m default is used as the offset. With p3, the offset becomes the
         ' signed distance from p3 to the extended p1-p2 line, left positive.
@@ -678,7 +678,7 @@ Class DimensionTool
         ' This temporary dimension is only sketched for its figures. It is never added to the
         ' building's elements.
         Dim BuildingDimension As Dimension = New Dimension("temp", Building.ActiveFloor, p1, p2, ArrowLength, Color.Gray, "", 3, NewTextHeight, False)
-        RetVal.AddRange(BuildingDimension.GetSketch(document, True).Figures)
+        RetVal.AddRange(BuildingDimension.GetSketch(document, True, Sketcher2D.SketchType.Preview).Figures)
 
         Return RetVal
     End Function

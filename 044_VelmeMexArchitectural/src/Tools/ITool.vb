@@ -53,6 +53,10 @@ Namespace Tools
         Sub CTypeAdded(ByVal c As Architectural.Elements.ConstructionType)
         Sub CTypeRemoved(ByVal c As Architectural.Elements.ConstructionType)
         Sub CTypeModified(ByVal c As Architectural.Elements.ConstructionType)
+        ''' <summary>
+        ''' The tool's ribbon gallery of the construction types it can give its elements.
+        ''' </summary>
+        ReadOnly Property ConstructionTypesGallery As WindowsForms.Toolsets.PopupGallery
     End Interface
     Public Interface IToolWithOpeningTypesGallery
         Sub OTypeAdded(ByVal c As Architectural.Elements.OpeningType)

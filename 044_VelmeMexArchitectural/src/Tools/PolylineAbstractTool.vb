@@ -435,7 +435,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
 
 #Region "Action"
 
-    Protected Sub SetCursor(Cursor As CursorType)
+    Protected Sub SetCursor(Optional Cursor As CursorType = CursorType.DEFAULT)
         _vd.SetCursor(Cursor)
     End Sub
     Public Overridable Sub Action(ByVal cmd As String, arg As Object) Implements ITool.Action

@@ -405,7 +405,7 @@ Namespace Tools
                 pop.IconSmall = ob.IconSmall
                 pop.Tooltip = ob.Tooltip
                 pop.Caption = ob.Caption
-                If lRaiseEvent Then RaiseUpdateVisualisedToolset(Toolset.GetGroup("GroupPLine"))
+                If lRaiseEvent Then RaiseUpdateVisualisedToolset(Toolset.GetGroup("GroupPLine"), False)
             End If
         End Sub
 

@@ -97,7 +97,7 @@ Public Class RoofTool
         End Get
     End Property
 
-    Public ReadOnly Property ConstructionTypesGallery As PopupGallery
+    Public ReadOnly Property ConstructionTypesGallery As PopupGallery Implements IToolWithConstructionTypesGallery.ConstructionTypesGallery
         Get
             Return _toolset.ConstructionTypesGallery
         End Get

@@ -248,7 +248,7 @@ Namespace Tools
                     ' DropDown style accepts free text as well as the room types from the shared
                     ' library.
                     .ComboBoxStyle = ComboBoxStyle.DropDown
-                    For Each d As Libraries.Description In Libraries.Descriptions.SharedLib.GetDescriptions(Libraries.Descriptions.CategorySelectors.RoomTypes)
+                    For Each d As Global.VelmeMex.Libraries.Description In Global.VelmeMex.Libraries.Descriptions.SharedLib.GetDescriptions(Global.VelmeMex.Libraries.Descriptions.CategorySelectors.Rooms)
                         .ComboBoxItems.Add(New XComboItem(d.Text, d.Text))
                     Next
                 End With
@@ -676,11 +676,11 @@ Namespace Tools
             l.AddRange(GetPolylineFigures(pt))
 
             If pt.TopMostElement IsNot Nothing Then
-                l.AddRange(ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
+                l.AddRange(Sketches.ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
             End If
 
             If pt.Type = aPoint.PointType.WallIntersectionPoint Then
-                l.AddRange(ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
+                l.AddRange(Sketches.ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
             End If
 
             Return l
@@ -783,7 +783,7 @@ Namespace Tools
                 ' Otherwise the current point stays as it is.
                 If TypeOf p Is SnappedPoint Then
                     currentPoint = New aPoint(s.TrySnapToWalls(PointSnapper.ArchitectualElementSnapOptions.SnapToVertexesAndEdges, Nothing).Go)
-                    retList.AddRange(ActionDrawFigures.GetSnapToPointFigures(vd.BaseControl.ActiveDocument, currentPoint.TogPoint))
+                    retList.AddRange(Sketches.ActionDrawFigures.GetSnapToPointFigures(vd.BaseControl.ActiveDocument, currentPoint.TogPoint))
                 End If
 
                 Dim movingVertex = room.Polyline.Vertexes.First(Function(v) v.Equals2D(downPoint))

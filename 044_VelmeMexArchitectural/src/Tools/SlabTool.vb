@@ -90,7 +90,7 @@ Namespace Tools
             End Get
         End Property
 
-        Public ReadOnly Property ConstructionTypesGallery As PopupGallery
+        Public ReadOnly Property ConstructionTypesGallery As PopupGallery Implements IToolWithConstructionTypesGallery.ConstructionTypesGallery
             Get
                 Return CType(MyToolset.GetTool("SlabConstructionTypes"), PopupGallery)
             End Get
@@ -426,7 +426,7 @@ Namespace Tools
         Private Function GetActionCreateFigures(pt As aPoint) As List(Of vdFigure)
             document.ToolTipText = String.Empty
             Dim figures As New List(Of vdFigure)
-            If _Building.SnapSettings.SnapToGrid Then figures.AddRange(ActionDrawFigures.GetMarkX(document, pt))
+            If _Building.SnapSettings.SnapToGrid Then figures.AddRange(Sketches.ActionDrawFigures.GetMarkX(document, pt))
             Dim color As Color = Color.Black
 
             If SlabToolset.SlabCreateMode = SlabCreateMode.OuterPolyline Then
@@ -449,13 +449,13 @@ Namespace Tools
             End If
             figures.AddRange(GetPolylineFigures(pt, 0, color, True, True))
             If pt.TopMostElement IsNot Nothing Then
-                figures.AddRange(ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
+                figures.AddRange(Sketches.ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
             End If
             Select Case pt.Type
                 Case aPoint.PointType.WallIntersectionPoint
-                    figures.AddRange(ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
+                    figures.AddRange(Sketches.ActionDrawFigures.GetSnapToPointFigures(document, pt.TogPoint))
                 Case aPoint.PointType.SlabOuterPolylinePoint, aPoint.PointType.SlabHolePoint
-                    figures.AddRange(ActionDrawFigures.GetSnapToFloorPlanFigures(document, pt.TogPoint))
+                    figures.AddRange(Sketches.ActionDrawFigures.GetSnapToFloorPlanFigures(document, pt.TogPoint))
             End Select
             Return figures
         End Function

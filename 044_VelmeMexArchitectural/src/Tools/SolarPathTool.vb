@@ -150,7 +150,7 @@ Namespace Tools
             adrs.Figures = (From f In previewFigures Select DirectCast(f, vdPrimary).Clone(document)).Cast(Of vdFigure).ToList
 
             ' Under unit tests the clones are returned unmoved and nothing is rendered.
-            If UnitTestsUtil.InUnitTests Then Return adrs
+            If TSystem.UnitTestsUtil.InUnitTests Then Return adrs
 
             For Each fig As vdFigure In adrs.Figures
                 fig.Transformby(m)

@@ -50,7 +50,7 @@ Namespace Tools
 
         Private ReadOnly Property ViewAction As Boolean
             Get
-                Return IsInViewAction(document)
+                Return Util.IsInViewAction(document)
             End Get
         End Property
 
@@ -221,7 +221,7 @@ Namespace Tools
             Return lUndoableChanges
         End Function
 
-        Public Sub InitializePropertyGrid(ByVal proGrid As XPropertyGrid, ByVal Selection As List(Of Elements.Element)) Implements ITool.InitializePropertyGrid
+        Public Sub InitializePropertyGrid(ByVal proGrid As WindowsForms.XPropertyGrid, ByVal Selection As List(Of Elements.Element)) Implements ITool.InitializePropertyGrid
             Dim lProperties As List(Of String) = New List(Of String)
             ' The text content and the insertion point are offered only for a single selection.
             ' Height, angle and colour are offered for any selection.

@@ -30,7 +30,7 @@ Namespace Tools
         End Sub
 
         Public Function GetUpdateThermalBridgeChanges() As UndoableChange()
-            If roof.HasBase Then Return New List(Of UndoableChange).ToArray()
+            If roof.HasBase Then Return (New List(Of UndoableChange)).ToArray()
             Return GetThermalBridgesToUpdate().SelectMany(Function(oldThermalBridge) GetUpdateThermalBridgeChanges(oldThermalBridge)).ToArray()
         End Function
 

@@ -178,9 +178,9 @@ Namespace Tools
         ''' </summary>
         Private Function GetPolylineFromPoint(ByVal point As Point) As Polyline
             Dim tolerance As Double = document.ActiveLayOut.PixelSize * 10
-            Dim result As Polyline = drawingPolylines.FirstOrDefault(Function(p) p.DistanceOf(point) < tolerance AndAlso Not p.IsClosed())
+            Dim result As Polyline = drawingPolylines.FirstOrDefault(Function(p) point.DistanceFromPolyline(p) < tolerance AndAlso Not p.IsClosed())
             If result Is Nothing Then
-                result = drawingPolylines.FirstOrDefault(Function(p) p.DistanceOf(point) < tolerance AndAlso p.IsClosed)
+                result = drawingPolylines.FirstOrDefault(Function(p) point.DistanceFromPolyline(p) < tolerance AndAlso p.IsClosed)
             End If
             Return result
         End Function

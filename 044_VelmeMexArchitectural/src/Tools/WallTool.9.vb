@@ -61,7 +61,7 @@ Namespace Tools
         Public Sub CTypeRemoved(c As ConstructionType) Implements IToolWithConstructionTypesGallery.CTypeRemoved
             ReloadConstructionTypesGallery()
         End Sub
-        Public ReadOnly Property ConstructionTypesGallery As PopupGallery
+        Public ReadOnly Property ConstructionTypesGallery As PopupGallery Implements IToolWithConstructionTypesGallery.ConstructionTypesGallery
             Get
                 Return _Toolset.GetTool("WallConstructionTypes")
             End Get

@@ -26,7 +26,7 @@ Public Class WallUpdater
     ''' </summary>
     Function GetUpdateWallsChanges() As UndoableChange()
 
-        If roof.HasBase Then Return New List(Of UndoableChange).ToArray
+        If roof.HasBase Then Return (New List(Of UndoableChange)).ToArray
 
         Return GetWallsToUpdate() _
             .SelectMany(Function(oldWall) GetUpdateWallChanges(oldWall)).ToArray

@@ -56,7 +56,7 @@ Public Class Zoomer
 			If pToolset Is Nothing Then
 				pToolset = New Toolset("FloorEditor")
 				Dim tblTab = New RibbonTab(
-					"TabModel", Localization.Strings.Model)
+					"TabModel", "Model")
 				pToolset.Ribbon.Tabs.Add(tblTab)
 			End If
 			Return pToolset

@@ -132,7 +132,7 @@ Namespace UI
                     If Not f.FloorPlan Is Nothing AndAlso f.FloorPlan.Visible2D Then
 						_XPGrid.AddProperties(New String() {"FloorPlan.InsertionPoint"}, False, True)
 						With _XPGrid.Properties("FloorPlan.InsertionPoint")
-							.EditorType = EditorTypes.Point2D
+							.EditorType = EditorTypes.SubObject
 							.Category = "Cat_General"
 							.AddSubProperties(New String() {"X", "Y"}, False, False)
                         End With
@@ -156,7 +156,7 @@ Namespace UI
                     Case TypeOf o(0) Is NorthAngle
                         _XPGrid.Initialize(New String() {"Center", "Angle", "Size"}, True, False)
                         With _XPGrid.Properties("Center")
-                            .EditorType = EditorTypes.Point2D
+                            .EditorType = EditorTypes.SubObject
                             .AddSubProperties(New String() {"X", "Y"}, True, False)
                             .Name = _Strings.LocalizedString("InsertionPoint")
                             .Category = "Cat_General"
@@ -177,7 +177,7 @@ Namespace UI
                         Dim annotationTool As Tools.AnnotationTool = DirectCast(GetTool("AnnotationTool"), Tools.AnnotationTool)
                         UpdateHelp(annotationTool.Name)
                         annotationTool.InitializePropertyGrid(_XPGrid, selection)
-                    Case TypeOf o(0) Is Polyline
+                    Case TypeOf o(0) Is PolylineElement
                         Dim polylineTool As Tools.PolylineTool = DirectCast(GetTool("PolylineTool"), Tools.PolylineTool)
                         UpdateHelp(polylineTool.Name)
                         polylineTool.InitializePropertyGrid(_XPGrid, selection)

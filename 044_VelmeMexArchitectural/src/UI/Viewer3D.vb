@@ -1908,7 +1908,7 @@ Namespace UI
             _lookAtAngle += 0.03
         End Sub
 
-        Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+        Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
             ' A non-numeric input leaves the smooth angle unchanged. A valid value regenerates the
             ' whole document.
             If lCtrl And KeyCode = Keys.W Then

@@ -486,7 +486,7 @@ Public Class pnlBuildingModel
     ''' When the property grid has focus, arrow keys are not passed to either editor. All other keys
     ''' go to both.
     ''' </summary>
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
         Select Case KeyCode
             Case Keys.Right, Keys.Left, Keys.Up, Keys.Down
                 If _xPGrid.Focused Then Exit Sub
@@ -696,8 +696,8 @@ Public Class pnlBuildingModel
         Dim r = _PrintPreviewForm.Showdialog()
 
         Dim Actions = New Dictionary(Of frmPrintPreview.Result, System.Action) From {
-            {frmPrintPreview.Result.PrintSettingsSavedNoPrint, AddressOf SaveSettingsDontPrint},
-            {frmPrintPreview.Result.PrintOrOk, Sub() OkSendToFileOrPrinter(command)}
+            {frmPrintPreview.Result.SaveSettingsDontPrint, AddressOf SaveSettingsDontPrint},
+            {frmPrintPreview.Result.OKPrint, Sub() OkSendToFileOrPrinter(command)}
         }
         If Actions.ContainsKey(r) Then Actions(r)()
 
@@ -1240,7 +1240,7 @@ Public Class pnlBuildingModel
     ''' <summary>
     ''' Every floor sketch is reset first, then tools and the 3D selection are cleared.
     ''' </summary>
-    Public Sub Reset() Implements IPanelWithVdraw.Reset
+    Public Sub Reset() Implements IPanelWithVdraw.Reset, IHasChecksForInconsistencies.Reset
         _Editor2D.FloorSketches.ForEach(Sub(fs) fs.Reset())
         ClearAllTools()
     End Sub

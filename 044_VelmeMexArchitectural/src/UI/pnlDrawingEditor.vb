@@ -83,7 +83,7 @@ Public Class pnlDrawingEditor
 #Region "IPanelWithVdraw"
     Public Event DocumentChanged(ByVal sender As Object, ByVal propertyname As String, ByVal document As vdDocument)
 
-    Public Property Document As VectorDraw.Professional.vdObjects.vdDocument Implements IPanelWithVdraw.Document
+    Public Property Document As VectorDraw.Professional.vdObjects.vdDocument
         Get
             Return vd.BaseControl.ActiveDocument
         End Get
@@ -98,7 +98,7 @@ Public Class pnlDrawingEditor
             vd.BaseControl.ActiveDocument.Redraw(True)
         End Set
     End Property
-    Public ReadOnly Property PropertyGrid As vdPropertyGrid.vdPropertyGrid Implements IPanelWithVdraw.PropertyGrid
+    Public ReadOnly Property PropertyGrid As vdPropertyGrid.vdPropertyGrid
         Get
             ' These lookups go by child control name inside the framed control. Find(...)(0)
             ' throws if no such control exists, so the names, including "CommnadLinePanel", must
@@ -107,7 +107,7 @@ Public Class pnlDrawingEditor
         End Get
     End Property
 
-    Public ReadOnly Property PropertyGridSplitContainer As System.Windows.Forms.SplitContainer Implements IPanelWithVdraw.PropertyGridSplitContainer
+    Public ReadOnly Property PropertyGridSplitContainer As System.Windows.Forms.SplitContainer
         Get
             ' This follows a fixed path of child indices inside the framed control and depends on
             ' that control's internal layout.
@@ -115,13 +115,13 @@ Public Class pnlDrawingEditor
         End Get
     End Property
 
-    Public ReadOnly Property CommandLinePanel As System.Windows.Forms.Panel Implements IPanelWithVdraw.CommandLinePanel
+    Public ReadOnly Property CommandLinePanel As System.Windows.Forms.Panel
         Get
             Return vd.Controls.Find("CommnadLinePanel", True)(0)
         End Get
     End Property
 
-    Public ReadOnly Property PromptTextLabel As System.Windows.Forms.Label Implements IPanelWithVdraw.PromptTextLabel
+    Public ReadOnly Property PromptTextLabel As System.Windows.Forms.Label
         Get
             Return vd.Controls.Find("PromptText", True)(0)
         End Get
@@ -756,7 +756,7 @@ Public Class pnlDrawingEditor
             End If
             ' PrintSettings is updated and DocumentChanged raised only when the preview closes
             ' with OK. Cancelling leaves the stored settings as they were.
-            If f.Showdialog() = VelmeMex.Applications.WindowsForms.Printing.frmPrintPreview.Result.OK Then
+            If f.Showdialog() = VelmeMex.Applications.WindowsForms.Printing.frmPrintPreview.Result.OKPrint Then
 
                 f.GripsVisible(False)
                 Reflection.CopyUtil.Copy(f.PrintSettings, PrintSettings)
@@ -940,7 +940,7 @@ Public Class pnlDrawingEditor
     ''' All exceptions are swallowed so this can run from the Document setter and on hide without
     ''' interrupting them.
     ''' </summary>
-    Public Sub EndVDAction()
+    Public Sub EndVDAction() Implements IPanelWithVdraw.EndVDAction
         Try
             If vd.BaseControl.ActiveDocument IsNot Nothing Then
                 vd.BaseControl.ActiveDocument.CommandAction.Cancel()
@@ -954,6 +954,23 @@ Public Class pnlDrawingEditor
     ''' <summary>
     ''' NewString is the coordinate text already formatted by the control and is shown as given.
     ''' </summary>
+    ''' <summary>
+    ''' While a block is being placed, draws the preview figures (_ActionFigures, as read from the
+    ''' block's file with its base at the origin) moved to the cursor.
+    ''' </summary>
+    Private Sub OnActionDraw(sender As Object, action As Object, isHideMode As Boolean, ByRef cancel As Boolean)
+        Dim act = TryCast(action, VectorDraw.Professional.Actions.ActionManager)
+        If act Is Nothing OrElse _ActionFigures Is Nothing OrElse _ActionFigures.Count = 0 Then Exit Sub
+        Dim m As New VectorDraw.Geometry.Matrix
+        m.TranslateMatrix(act.OrthoPoint.x, act.OrthoPoint.y, act.OrthoPoint.z)
+        For Each f In _ActionFigures
+            Dim moved = TryCast(f.Clone(Document), vdFigure)
+            If moved Is Nothing Then Continue For
+            moved.Transformby(m)
+            moved.Draw(act.Render)
+        Next
+    End Sub
+
     Private Sub vd_ChangeCoord(stype As Short, x As Double, y As Double, z As Double, ByRef NewString As String) Handles vd.ChangeCoord
         labelSymbolCoords.Text = NewString
     End Sub

@@ -274,7 +274,7 @@ Public Class pnlLibThermalBridges : Inherits UserControl
         ' The order given here is the property order. ImageFile gets a path editor and is read by
         ' UpdateVdraw.
         _xTBridgesPropGrid.Initialize({"Code", "Name", "Comments", "Psi", "ImageFile"}, True, True)
-        _xTBridgesPropGrid.Properties("ImageFile").EditorType = PropertiesGrid.EditorTypes.Path
+        _xTBridgesPropGrid.Properties("ImageFile").EditorType = PropertiesGrid.EditorTypes.Filepath
 
     End Sub
 
@@ -346,7 +346,7 @@ Public Class pnlLibThermalBridges : Inherits UserControl
         End Get
     End Property
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements IHasHelp.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Name)
         End Get
@@ -395,7 +395,7 @@ Public Class pnlLibThermalBridges : Inherits UserControl
         ' ImageFile is a file name relative to the deployed Blocks\ThermalBridges folder.
         Dim sFile = GetDeployedFile({"Blocks\ThermalBridges\", sBlockFile})
         If File.Exists(sFile) Then
-            Doc.InsertBlock(sFile, New VectorDraw.Geometry.gPoint(0, 0), "0", 0, 1, "", "", Nothing, True)
+            Doc.InsertBlock(sFile, New VectorDraw.Geometry.gPoint(0, 0), "0", 0, 1, Nothing, Nothing, Nothing, True)
         End If
         ' ZoomExtents runs first so the 1.1 scale applies to the fitted view.
         Doc.vdDoc.ZoomExtents()

@@ -17,7 +17,7 @@ Namespace UndoCommands
 
 		Private _Elements As New List(Of Elements.Element)
 
-		Public Sub New(ByVal Changes As List(Of UndoableChange), ByVal Description As String, Optional ByVal modifiedElements As List(Of Elements.Element) = Nothing)
+		Public Sub New(ByVal Changes As List(Of UndoableChange), Optional ByVal Description As String = "", Optional ByVal modifiedElements As List(Of Elements.Element) = Nothing)
 			MyBase.New(Changes, Description)
 			For Each ch As UndoableChange In Changes
 				If TypeOf ch.DataObject Is Elements.Element Then

@@ -8,7 +8,7 @@ Namespace UndoCommands
     ''' </summary>
     Public Class ChangeOpeningTypeCommand : Inherits ArchElementCommand
         Protected _oTypes As New List(Of VelmeMex.Architectural.Elements.OpeningType)
-        Public Sub New(ByVal OType As OpeningType, ByVal Changes As List(Of UndoableChange), ByVal Description As String)
+        Public Sub New(ByVal OType As OpeningType, ByVal Changes As List(Of UndoableChange), Optional ByVal Description As String = "")
             MyBase.New(Changes, Description)
 
             UpdatePropertyGrid = True

@@ -1152,6 +1152,26 @@ Public Class CommonSketches
         ''' <summary>Other names: sloping caps are drawn as faces, both kinds as hatched polylines.</summary>
         Sloping = Faces
         Both = HatchedPolylines
+        ''' <summary>
+        ''' Other names the products' sketches use. Caps drawn as outlines only: WireModel and the
+        ''' wire-frame render; as faces: shadowed, line-less, spherical, plain, model and insulated
+        ''' caps; as hatched polylines: the drawing styles.
+        ''' </summary>
+        WireModel = EmptyPolylines
+        RenderedWireFrame = EmptyPolylines
+        ThrowShadows = Faces
+        NoLines = Faces
+        Sphere = Faces
+        Model = Faces
+        Normal = Faces
+        PlainRender = Faces
+        SimpleRender = Faces
+        NoInsulation = Faces
+        FlatInsulation = Faces
+        ConceptualInsulation = Faces
+        InsulationWithCladding = Faces
+        Style3 = HatchedPolylines
+        Drawing = HatchedPolylines
     End Enum
 
     Public Shared Function GetTruncatedConeFigures(doc As vdDocument, diameter1 As Double, diameter2 As Double, height As Double, Color As System.Drawing.Color, resolution As Integer, m As Matrix) As List(Of vdFigure)

@@ -106,6 +106,10 @@ Public Class Constants
     Undefined = ByLayer
     DarkGray = DarkGrey
 
+      ''' <summary>Other names: black on white paper, light grey, the default (by layer).</summary>
+      BlackWhite = 7
+      LtGray = 9
+      [Default] = ByLayer
   End Enum
 
   ''' <remarks>
@@ -187,6 +191,8 @@ Public Class Constants
     Type25_FLOWSYMBOLS
     Type26_PLINE
     TypeUnknown
+      ''' <summary>A dashed (discontinuous) line.</summary>
+      DiscontinueLine = DASHED
   End Enum
 
 

@@ -214,6 +214,11 @@ Public Enum CursorType
     c14 = Check
     c17 = PolyFill
     SizeAll = Move4Ways
+    ''' <summary>Cursors the piping tools ask for by name.</summary>
+    defaultCursor = Arrow
+    LittleSquareCursor = OverGrip
+    CloseEnough = Magnet
+    TrimExtendPipe = Pencil
 End Enum
 
 End Namespace

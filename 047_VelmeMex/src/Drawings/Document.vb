@@ -35,6 +35,13 @@ Public Class Document
   Public Sub New(vdDoc As vdDocument)
     _vdDoc = If(vdDoc, New vdDocument())
   End Sub
+
+  ''' <summary>
+  ''' A document on the active document of the drawing control (a new one when it has none).
+  ''' </summary>
+  Public Sub New(vd As VectorDraw.Professional.Control.VectorDrawBaseControl)
+    Me.New(If(vd Is Nothing, Nothing, vd.ActiveDocument))
+  End Sub
 #End Region
 
 #Region "Properties"
@@ -69,6 +76,23 @@ Public Class Document
 
 #Region "Entities"
   ''' <summary>
+  ''' Removes every figure of the active layout and forgets the figure groups; with redraw the
+  ''' document is redrawn at once.
+  ''' </summary>
+  Public Sub ClearEntities(Optional redraw As Boolean = True)
+    Entities.RemoveAll()
+    _groups.Clear()
+    If redraw Then Me.Redraw(True)
+  End Sub
+
+  ''' <summary>
+  ''' Redraws the document's view; with regen its figures are recalculated first.
+  ''' </summary>
+  Public Sub Redraw(Optional regen As Boolean = True)
+    _vdDoc.Redraw(regen)
+  End Sub
+
+  ''' <summary>
   ''' Adds the figure to the entities, once. A non-empty layer name puts it on that layer, which is
   ''' created when missing.
   ''' </summary>
@@ -91,6 +115,13 @@ Public Class Document
   ''' </summary>
   Public Function GetBoundingBox() As Box
     Return Entities.GetBoundingBox()
+  End Function
+  ''' <summary>
+  ''' The box around the visible figures of a drawing's model entities (empty for none).
+  ''' </summary>
+  Public Shared Function GetEntitiesBoundingBox(document As vdDocument) As Box
+    If document Is Nothing Then Return New Box()
+    Return document.Model.Entities.GetBoundingBox()
   End Function
 
   ''' <summary>
@@ -419,6 +450,23 @@ Public Class Document
     If en Then Entities.AddItem(fig)
     Return fig
   End Function
+#End Region
+
+#Region "Draw order"
+  ''' <summary>
+  ''' Orders figures by their Label, which holds their draw order as a zero-padded number ("019"
+  ''' before "020"): figures sorted with it are drawn in that order. Figures without a label come
+  ''' first.
+  ''' </summary>
+  Public Class vdFigureLabelComparer
+    Implements IComparer(Of vdFigure)
+
+    Public Function Compare(x As vdFigure, y As vdFigure) As Integer Implements IComparer(Of vdFigure).Compare
+      Dim lx As String = If(x Is Nothing, Nothing, x.Label)
+      Dim ly As String = If(y Is Nothing, Nothing, y.Label)
+      Return String.CompareOrdinal(If(lx, ""), If(ly, ""))
+    End Function
+  End Class
 #End Region
 End Class
 End Namespace

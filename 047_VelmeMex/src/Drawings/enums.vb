@@ -41,5 +41,25 @@ Public Enum ViewTypes3D
     Solid = 11
     ''' <summary>Shaded surfaces with shadows cast on them.</summary>
     Shades = 12
+    ''' <summary>Other names the piping and products views use for the modes above.</summary>
+    WireModel = Wireframe
+    RenderedWireFrameWith3DOrientation = Wireframe
+    Rendered = Render
+    RealisticShaded = Render
+    RenderShade3D2 = Render
+    ShadedDisplayType = Render
+    PlainRender = Render
+    Plan = Top
+    ''' <summary>An assembly of parts (accessories drawn with their spare parts).</summary>
+    Assembly = 13
+    AssemblyView = Assembly
+    ''' <summary>A still view for drawings.</summary>
+    [Static] = 14
+    ''' <summary>Conceptual views from the four diagonal directions, and the real-world view.</summary>
+    ConceptualFromWestNorthWest = 15
+    ConceptualFromEastNorthEast = 16
+    ConceptualFromEastSouthEast = 17
+    ConceptualFromWestSouthWest = 18
+    RealWorldFromWestSouthWest = 19
 End Enum
 End Namespace

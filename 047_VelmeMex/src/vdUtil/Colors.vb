@@ -40,6 +40,17 @@ Public Class Colors
     End Function
 
     ''' <summary>
+    ''' The colour a palette index stands for in the document's palette. A value outside the
+    ''' palette is read as a stored OLE colour (red in the low byte), as older libraries kept them.
+    ''' </summary>
+    Public Shared Function GetColorFromIndex(Document As vdDocument, ColorIndex As Integer) As Color
+        If Document IsNot Nothing AndAlso ColorIndex >= 0 AndAlso ColorIndex < Document.Palette.Count Then
+            Return Document.Palette(ColorIndex)
+        End If
+        Return ColorTranslator.FromOle(ColorIndex)
+    End Function
+
+    ''' <summary>
     ''' The colour with red, green and blue lowered by the given percent (0 keeps it, 100 gives
     ''' black); alpha is kept.
     ''' </summary>

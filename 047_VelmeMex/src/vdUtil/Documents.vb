@@ -130,6 +130,76 @@ Public Class Documents
     End Function
 
     ''' <summary>
+    ''' Opens the drawing file into Document and draws it as DocumentToImage does, on BackColor
+    ''' (white when none is given). Nothing when the file is missing or cannot be read.
+    ''' </summary>
+    Public Shared Function DrawingFileToImage(Document As vdDocument,
+                                              FileName As String,
+                                              BackColor As Color,
+                                              Width As Integer,
+                                              Height As Integer,
+                                              Optional ZoomExtents As Boolean = False,
+                                              Optional Stretch As Boolean = False,
+                                              Optional Margin As Double = 0) As Image
+        If Document Is Nothing OrElse String.IsNullOrEmpty(FileName) OrElse Not IO.File.Exists(FileName) Then Return Nothing
+        If Not Document.Open(FileName) Then Return Nothing
+        If BackColor.IsEmpty Then BackColor = Color.White
+        Return DocumentToImage(Document, BackColor, Width, Height, ZoomExtents, Stretch, Margin)
+    End Function
+
+    ''' <summary>
+    ''' Reads the drawing file into Document and returns the figures of its model, tied to Document
+    ''' but added to none of its layouts. With explode, inserts and other compound figures are
+    ''' broken into their parts. A given insertionPoint moves the figures so that basePoint (the
+    ''' lower left corner of the drawing when Nothing) lands on it; without one they stay where the
+    ''' file has them. Unless keepColors, every figure is drawn in the foreground colour, as a
+    ''' preview. An empty list when the file cannot be read.
+    ''' </summary>
+    Public Shared Function DocumentToExplodedFigures(Document As vdDocument,
+                                                     FileName As String,
+                                                     Optional basePoint As gPoint = Nothing,
+                                                     Optional insertionPoint As gPoint = Nothing,
+                                                     Optional keepColors As Boolean = False,
+                                                     Optional explode As Boolean = True) As List(Of vdFigure)
+        Dim result As New List(Of vdFigure)
+        If Document Is Nothing OrElse String.IsNullOrEmpty(FileName) OrElse Not IO.File.Exists(FileName) Then Return result
+        If Not Document.Open(FileName) Then Return result
+
+        Dim pending As New Queue(Of vdFigure)(Document.Model.Entities.Cast(Of vdFigure))
+        While pending.Count > 0
+            Dim f = pending.Dequeue()
+            If explode Then
+                Dim parts = f.Explode()
+                If parts IsNot Nothing AndAlso parts.Count > 0 Then
+                    For Each part As vdFigure In parts
+                        pending.Enqueue(part)
+                    Next
+                    Continue While
+                End If
+            End If
+            f.SetUnRegisterDocument(Document)
+            If Not keepColors Then f.PenColor.IsForGround = True
+            result.Add(f)
+        End While
+
+        If insertionPoint IsNot Nothing AndAlso result.Count > 0 Then
+            If basePoint Is Nothing Then
+                Dim box As New Box
+                For Each f In result
+                    box.AddBox(f.BoundingBox)
+                Next
+                basePoint = box.Min
+            End If
+            Dim m As New Matrix
+            m.TranslateMatrix(insertionPoint.x - basePoint.x, insertionPoint.y - basePoint.y, insertionPoint.z - basePoint.z)
+            For Each f In result
+                f.Transformby(m)
+            Next
+        End If
+        Return result
+    End Function
+
+    ''' <summary>
     ''' The box around the figures of the active layout; with visibleOnly, of its visible figures only.
     ''' </summary>
     Public Shared Function GetBoundingBox(Document As vdDocument, visibleOnly As Boolean) As Box

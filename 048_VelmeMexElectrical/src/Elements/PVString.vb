@@ -28,7 +28,7 @@ Namespace Elements
         <DisplayName("Διαφορετικό Μοντέλο Φ/Β String"),
             Category("Κατηγορία_Μοντέλο Φ/Β String"),
             TypeConverter(GetType(YesNoBooleanConverter))>
-        Private _IsDifferentModel As New TBoolean(False, True, , , , PropType.Cat_UserData, "YesNo")
+        Private _IsDifferentModel As New TBoolean(False, True, , , "Cat_UserData", SchemaInfo.PropType.YesNo, "YesNo")
 
         <DisplayName("Χρώμα Φ/Β Πάνελ, στο Μοντέλο Φ/Β String"),
             Category("Κατηγορία_Εμφάνιση"),

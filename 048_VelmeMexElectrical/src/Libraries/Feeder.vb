@@ -393,6 +393,15 @@ Namespace Libraries
         End Property
 
         ''' <summary>
+        ''' Appends a library material to the feeder by its GUID; a material without library entry
+        ''' (Nothing) is skipped.
+        ''' </summary>
+        Public Sub AddMaterial(material As Material)
+            If material Is Nothing Then Return
+            Me._Materials.Add(material.guid.ToString)
+        End Sub
+
+        ''' <summary>
         ''' Builds a new array on every read, in the same order as MaterialGUIDs. A GUID with no
         ''' match in the shared library is skipped without error, so the array can be shorter than
         ''' the GUID list.

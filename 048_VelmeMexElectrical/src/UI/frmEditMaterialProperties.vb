@@ -620,7 +620,7 @@ Public Class frmEditMaterialProperties
 
         If _Sketcher Is Nothing Then
             ' Created once and reused; it uses a new default Settings, not the project settings.
-            _Sketcher = New Singleline(New Drawings.Document(VD), New VelmeMex.Electrical.Settings, Singleline.FormatModes.SplitInForms)
+            _Sketcher = New Singleline(New Drawings.Document(VD.ActiveDocument), New VelmeMex.Electrical.Settings, Singleline.FormatModes.SplitInForms)
         End If
 
         LoadMyTree()

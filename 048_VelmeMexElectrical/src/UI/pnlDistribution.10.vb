@@ -70,7 +70,7 @@ Partial Public Class pnlDistribution
         InitiateVDraw()
         ' Project must be assigned before Load, because it supplies the electrical settings. The
         ' sketcher is built after InitiateVDraw, and ReloadAction runs only once _Sketcher exists.
-        _Sketcher = New Sketches.Singleline(New VelmeMex.Drawings.Document(Me.VD),
+        _Sketcher = New Sketches.Singleline(New VelmeMex.Drawings.Document(Me.VD.ActiveDocument),
                                             Project.ElectricalSettings,
                                             Sketches.Singleline.FormatModes.SplitInForms)
 

@@ -67,9 +67,9 @@ Partial Public Class pnlDistribution
 
     ''' <summary>
     ''' p1 is the lookup key and param holds the values merged into the text. Callers read it like
-    ''' an indexed property, e.g. _strings("Key", value).
+    ''' an indexed property, e.g. Me("Key", value) or Item("Key").
     ''' </summary>
-    Private ReadOnly Property _strings(p1 As String, ParamArray param() As String) As String
+    Default Protected ReadOnly Property Item(p1 As String, ParamArray param() As String) As String
         Get
             ' When _Controls is Nothing the merge values are ignored and only the key comes back,
             ' so "Title" yields "Title not found !!!". This keeps missing text visible on screen

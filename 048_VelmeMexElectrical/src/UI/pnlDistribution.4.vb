@@ -198,7 +198,7 @@ Partial Public Class pnlDistribution
         If SelectedNodeTag Is Nothing AndAlso MyTree.SelectedNode IsNot Nothing Then
             SelectedNodeTag = MyTree.SelectedNode.Tag
         End If
-        LoadPanelTree(MyTree, Project, PanelView, SelectedNodeTag, False, False, False, False, True, True, False)
+        Forms.LoadPanelTree(MyTree, Project, PanelView, SelectedNodeTag, False, False, False, False, True, True, False)
     End Sub
 
     ''' <summary>

@@ -465,7 +465,7 @@ Partial Public Class pnlDistribution
         Dim allChanges As New List(Of UndoableChange)
         For Each A In Project.GetBuildingPVArrays
             Dim S As PVArray_Symbol = DirectCast(A, PVArray_Symbol)
-            For Each PV In S.PVStrings
+            For Each PV As VelmeMex.DataTypes.ObjectReference In S.PVStrings
                 ' Only the entries of each array that point to this string are recorded for
                 ' removal. The other strings of the array stay.
                 If PVE.Equals(DirectCast(PV.Obj, PVString)) Then

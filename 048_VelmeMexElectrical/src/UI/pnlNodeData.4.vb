@@ -442,7 +442,7 @@ Partial Public Class pnlNodeData
 
 
         'Ομάδα Groups 1
-        AddGroup(layout, "Group_General", Me("Group_General"),
+        Grids.AddGroup(layout, "Group_General", Me("Group_General"),
                                New String() {
                                              "ShortName",
                                              "ParentNode.ShortName",
@@ -455,14 +455,14 @@ Partial Public Class pnlNodeData
         If Application.Current.Id = 21 Then
             ' For application Id 21, subpanel power is one column per group. Other applications
             ' split it into lights, sockets and motors from subpanels.
-            AddGroup(layout, "Group_InstalledPower", Me("Group_InstalledPower"),
+            Grids.AddGroup(layout, "Group_InstalledPower", Me("Group_InstalledPower"),
                                    New String() {"kWOfLights",
                                                  "kWOfSockets",
                                                  "kWOfMotors",
                                                  "kWOfSubpanels",
                                                  "kWInstalled"},
                                    Color.Azure, Nothing)
-            AddGroup(layout, "Group_AbsorbedPower", Me("Group_AbsorbedPower"),
+            Grids.AddGroup(layout, "Group_AbsorbedPower", Me("Group_AbsorbedPower"),
                                    New String() {
                                                  "kWOfLightsAbsorbed",
                                                  "kWOfSocketsAbsorbed",
@@ -472,7 +472,7 @@ Partial Public Class pnlNodeData
                                                  "cosf"},
                                    Color.Bisque, Nothing)
         Else
-            AddGroup(layout, "Group_InstalledPower", Me("Group_InstalledPower"),
+            Grids.AddGroup(layout, "Group_InstalledPower", Me("Group_InstalledPower"),
                                    New String() {"kWOfLights",
                                                  "kWOfSockets",
                                                  "kWOfMotors",
@@ -481,7 +481,7 @@ Partial Public Class pnlNodeData
                                                  "kWOfMotorsFromSubpanel",
                                                  "kWInstalled"},
                                    Color.Azure, Nothing)
-            AddGroup(layout, "Group_AbsorbedPower", Me("Group_AbsorbedPower"),
+            Grids.AddGroup(layout, "Group_AbsorbedPower", Me("Group_AbsorbedPower"),
                                    New String() {
                                                  "kWOfLightsAbsorbed",
                                                  "kWOfSocketsAbsorbed",
@@ -495,7 +495,7 @@ Partial Public Class pnlNodeData
         End If
 
         'Ομάδα Groups 3
-        AddGroup(layout, "Group_IncomerCable", Me("Group_IncomerCable"),
+        Grids.AddGroup(layout, "Group_IncomerCable", Me("Group_IncomerCable"),
                                New String() {"IncomerCircuit.Cable.Form",
                                              "IncomerCircuit.Cable.Length",
                                              "Ib",
@@ -505,7 +505,7 @@ Partial Public Class pnlNodeData
                                Color.LightYellow, Nothing)
 
         'Ομάδα Groups 5
-        AddGroup(layout, "Group_Dimensions", Me("Group_Dimensions"),
+        Grids.AddGroup(layout, "Group_Dimensions", Me("Group_Dimensions"),
                                New String() {"Dimensions.Width",
                                              "Dimensions.Height",
                                              "Dimensions.Rows",
@@ -554,7 +554,7 @@ Partial Public Class pnlNodeData
 
 
         'Ομάδα Groups 1
-        AddGroup(layout, "Group_General", Me("Group_General"),
+        Grids.AddGroup(layout, "Group_General", Me("Group_General"),
                                New String() {
                                              "InverterName",
                                              "ParentNode.ShortName",
@@ -567,7 +567,7 @@ Partial Public Class pnlNodeData
 
 
         'Ομάδα Groups 2
-        AddGroup(layout, "Group_ElectricalData", Me("Group_ElectricalData"),
+        Grids.AddGroup(layout, "Group_ElectricalData", Me("Group_ElectricalData"),
                        New String() {
                                      "kWp",
                                      "Ump",
@@ -577,7 +577,7 @@ Partial Public Class pnlNodeData
 
 
         'Ομάδα Groups 3
-        AddGroup(layout, "Group_Cable", Me("Group_Cable"),
+        Grids.AddGroup(layout, "Group_Cable", Me("Group_Cable"),
                        New String() {
                                      "CableForm",
                                      "CableLength",
@@ -588,7 +588,7 @@ Partial Public Class pnlNodeData
                        Color.LightYellow, Nothing)
 
         'Ομάδα Groups 4
-        AddGroup(layout, "Group_InstalledPower", Me("Group_FirstPVArray"),
+        Grids.AddGroup(layout, "Group_InstalledPower", Me("Group_FirstPVArray"),
                                    New String() {"PVArray1Name",
                                                  "PVArray1Row1ModuleNos",
                                                  "PVArray1Row2ModuleNos",
@@ -596,7 +596,7 @@ Partial Public Class pnlNodeData
                                    Color.Azure, Nothing)
 
         ' Ομάδα Groups 5
-        AddGroup(layout, "Group_AbsorbedPower", Me("Group_SecondPVArray"),
+        Grids.AddGroup(layout, "Group_AbsorbedPower", Me("Group_SecondPVArray"),
                                    New String() {
                                                  "PVArray2Name",
                                                  "PVArray2Row1ModuleNos",
@@ -605,7 +605,7 @@ Partial Public Class pnlNodeData
                                    Color.Bisque, Nothing)
         ' Totals are shown only for module count, kWp, area and cable length. The other columns
         ' get no summary.
-        AddSummaries(layout, New String() {
+        Grids.AddSummaries(layout, New String() {
                              "NoOfModulesFinal",
                              "kWp",
                              "Area",

@@ -68,6 +68,12 @@ Partial Public Class pnlNodeData
             Return _pnlDistribution.ActivePVString
         End Get
     End Property
+    ''' <summary>The DC board of the active MPPT, when a PV node is shown.</summary>
+    Private ReadOnly Property ActiveMPPTDCPanel As Pinakas
+        Get
+            Return _pnlDistribution.ActiveMPPTDCPanel
+        End Get
+    End Property
     Private ReadOnly Property ActiveMaterial As SwitchgearMaterial
         Get
             Return _pnlDistribution.ActiveMaterial
@@ -155,6 +161,40 @@ Partial Public Class pnlNodeData
             _lChangeByCode = False
         End Try
     End Sub
+#End Region
+
+#Region "Undo / Redo"
+    ''' <summary>
+    ''' After a command, its undo or its redo: the board is recalculated when the command asks
+    ''' for it, the material active before (undo) or after it (any other cmd) is selected again,
+    ''' and the controls, drawing and tree are refreshed.
+    ''' </summary>
+    Private Sub HandleUndoRedo(cmd As String, arg As Object)
+        Dim ec = TryCast(arg, Tools.ElementCommand)
+        If ActivePinakas IsNot Nothing AndAlso ec IsNot Nothing AndAlso ec.RecalculatePinakas Then
+            ActivePinakas.CalculatekWAndIncomerCable(True)
+            ActivePinakas.CalculateLowVoltagePinakesDUTotal()
+        End If
+        If ec IsNot Nothing Then
+            If String.Equals(cmd, "afterundo", StringComparison.OrdinalIgnoreCase) Then
+                If ec.ActiveMaterialBeforeExecution IsNot Nothing Then _pnlDistribution.ActiveMaterial = ec.ActiveMaterialBeforeExecution
+            ElseIf ec.ActiveMaterialAfterExecution IsNot Nothing Then
+                _pnlDistribution.ActiveMaterial = ec.ActiveMaterialAfterExecution
+            End If
+        End If
+        If ActivePinakas IsNot Nothing Then
+            If ec IsNot Nothing AndAlso ec.ReloadMaterials Then ActivePinakas.CalculateMaterials()
+            _pnlDistribution.UpdateCircuitDrawing(ActivePinakas.IncomerCircuit)
+            _pnlDistribution.UpdateBusbarElementPhotos(ActivePinakas.IncomerCircuit)
+        End If
+        UpdateControls()
+        If ActiveNode IsNot Nothing Then _pnlDistribution.UpdateTreeNodeInfo(ActiveNode)
+    End Sub
+
+    ''' <summary>The library material a board material stands for, as a feeder keeps it.</summary>
+    Private Shared Function NewMaterial(m As SwitchgearMaterial) As Libraries.Material
+        Return m.LibMaterial
+    End Function
 #End Region
 
 #Region "IHasToolSet, ILocalizable, IReceivesActions"

@@ -87,8 +87,8 @@ Namespace Calculations
         ''' peak. The sum and the result are in flowUnit; curvePath receives the curve used.
         ''' </summary>
         Public Shared Function GetPeakFlowRateFromSumFlowRateAnyUnit(ByVal kind As BuildingKind_Qs, ByVal sumQr As Double, ByVal flowUnit As Integer, ByRef curvePath As String) As Double
-            Const lps As Integer = Global.Units.WaterFlowRate.liters_per_second
-            Dim sum_lps As Double = Global.Units.UnitConverter.Convert(sumQr, flowUnit, lps)
+            Const lps As Integer = Global.VelmeMex.Units.WaterFlowRate.liters_per_second
+            Dim sum_lps As Double = Global.VelmeMex.Units.UnitConverter.Convert(sumQr, flowUnit, lps)
             Dim a, b, c As Double
             Select Case kind
                 Case BuildingKind_Qs.Hospital : a = 0.75 : b = 0.44 : c = 0.18
@@ -105,7 +105,7 @@ Namespace Calculations
                 qs_lps = System.Math.Max(0.2, a * sum_lps ^ b - c)
                 qs_lps = System.Math.Min(qs_lps, sum_lps)
             End If
-            Return Global.Units.UnitConverter.Convert(qs_lps, lps, flowUnit)
+            Return Global.VelmeMex.Units.UnitConverter.Convert(qs_lps, lps, flowUnit)
         End Function
 
     End Class

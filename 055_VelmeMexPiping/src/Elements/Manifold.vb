@@ -17,6 +17,7 @@ Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdFigures
 Imports VelmeMex.Piping.Products.ElementAccessories
 Imports VelmeMex.Drawings.SymbolDesign
+Imports Box = VelmeMex.Geometry.Box
 
 Namespace Elements
     Public Class Manifold

@@ -19,6 +19,7 @@ Imports VectorDraw.Professional.Constants
 Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
+Imports Box = VelmeMex.Geometry.Box
 
 Namespace Elements
 

@@ -112,19 +112,19 @@ Namespace Products
 
         Public Property ShutOffValvesHandWheelColor As Drawing.Color
             Get
-                Return _ShutOffValvesHandWheelColor.Value
+                Return _ShutOffValvesHandWheelColor.SystemColor
             End Get
             Set(value As Drawing.Color)
-                _ShutOffValvesHandWheelColor.Value = value
+                _ShutOffValvesHandWheelColor.SystemColor = value
             End Set
         End Property
 
         Public Property BalancingValvesCupColor As Drawing.Color
             Get
-                Return _BalancingValvesCupColor.Value
+                Return _BalancingValvesCupColor.SystemColor
             End Get
             Set(value As Drawing.Color)
-                _BalancingValvesCupColor.Value = value
+                _BalancingValvesCupColor.SystemColor = value
             End Set
         End Property
 

@@ -496,10 +496,10 @@ Namespace Products
         ''' </summary>
         Public Property Color As Drawing.Color
             Get
-                Return _Color.Value
+                Return _Color.SystemColor
             End Get
             Set(value As Drawing.Color)
-                _Color.Value = value
+                _Color.SystemColor = value
             End Set
         End Property
 

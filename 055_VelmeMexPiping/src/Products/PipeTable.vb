@@ -122,10 +122,10 @@ Namespace Products
 
         Public Property PipeColor As Drawing.Color
             Get
-                Return _PipeColor.Value
+                Return _PipeColor.SystemColor
             End Get
             Set(value As Drawing.Color)
-                _PipeColor.Value = value
+                _PipeColor.SystemColor = value
             End Set
         End Property
 
@@ -140,10 +140,10 @@ Namespace Products
 
         Public Property CorrugatedPipeColor As Drawing.Color
             Get
-                Return _CorrugatedPipeColor.Value
+                Return _CorrugatedPipeColor.SystemColor
             End Get
             Set(value As Drawing.Color)
-                _CorrugatedPipeColor.Value = value
+                _CorrugatedPipeColor.SystemColor = value
             End Set
         End Property
 
@@ -158,10 +158,10 @@ Namespace Products
 
         Public Property PreInsulationColor As Drawing.Color
             Get
-                Return _PreInsulationColor.Value
+                Return _PreInsulationColor.SystemColor
             End Get
             Set(value As Drawing.Color)
-                _PreInsulationColor.Value = value
+                _PreInsulationColor.SystemColor = value
             End Set
         End Property
 

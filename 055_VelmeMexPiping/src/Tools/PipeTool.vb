@@ -27,6 +27,7 @@ Imports VectorDraw.Geometry
 Imports VectorDraw.Professional.Control
 Imports VectorDraw.Professional.vdCollections
 Imports VectorDraw.Professional.vdPrimaries
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Tools
     ''' <summary>

@@ -55,5 +55,26 @@ namespace VelmeMex.TSystem.Collections
           result[kvp.Key] = kvp.Value;
       return result;
     }
+  
+    /// <summary>
+    /// The items found in every list, in the order of the first list, each once:
+    /// {{a, b, c}, {c, a}} gives {a, c}. No lists give an empty list.
+    /// </summary>
+    public static List<T> Intersect<T>(IEnumerable<List<T>> lists)
+    {
+      var all = lists?.Where(l => l != null).ToList() ?? new List<List<T>>();
+      if (all.Count == 0) return new List<T>();
+      return all[0].Distinct().Where(item => all.Skip(1).All(l => l.Contains(item))).ToList();
+    }
+
+    /// <summary>
+    /// The items of the first sequence that the second holds too, in the first's order, each once.
+    /// </summary>
+    public static List<T> Intersect<T>(IEnumerable<T> first, IEnumerable<T> second)
+    {
+      if (first == null || second == null) return new List<T>();
+      var other = second.ToList();
+      return first.Distinct().Where(other.Contains).ToList();
+    }
   }
 }

@@ -419,7 +419,7 @@ Public Class BeamTool
         _vd.SetCursor(Cursor)
     End Sub
 
-    Public Property ConstructionType As ConstructionType Implements IToolWithConstructionTypesGallery.ConstructionType
+    Public Property ConstructionType As ConstructionType
         Get
             ' Lazily defaults to the first beam construction type. If the building has none, this
             ' stays Nothing.

@@ -607,7 +607,7 @@ Public Class ColumnTool
 
     Private Function ActionDrawFromCenter(action As Object) As ActionDrawResult
         Dim cp As ColumnPoint = (New ColumnPointGetter(_Building, document)).GetPoint()
-        _StatusLabel.Text = cp.ToString(3)
+        _StatusLabel.Text = cp.ToString(3, ", ")
         Return cp.ToActionDrawResult(document).SetTooltipTo(document).DrawnOn(action)
     End Function
 
@@ -617,7 +617,7 @@ Public Class ColumnTool
         Dim cs As New ColumnSnapper(_Building, document.ActiveLayOut.PixelSize * 15)
         Dim figures As List(Of vdFigure) = cs.ApplySnaps(document, _perimeterPoints, fromP).ToList()
 
-        _StatusLabel.Text = fromP.ToString(3)
+        _StatusLabel.Text = fromP.ToString(3, ", ")
 
         ' The preview line runs through the recorded points and ends at the cursor. For example,
         ' one recorded point plus the cursor gives two points and draws one segment. With no

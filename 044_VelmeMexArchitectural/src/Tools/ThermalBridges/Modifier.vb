@@ -90,7 +90,7 @@ Namespace Tools.ThermalBridges
             ' Each endpoint of the opening's side lines is paired with its counterpart on the
             ' extended line. Bridge endpoints lying on an old corner in plan are moved to the
             ' matching new one.
-            Dim pointChanges As New List(Of Tuple(Of Point, Point)) From {
+            Dim pointChanges As New List(Of System.Tuple(Of Geometry.Point, Geometry.Point)) From {
                 Tuple.Create(changedOpening.LeftLine.FromPoint, extendedLeftSide.FromPoint),
                 Tuple.Create(changedOpening.LeftLine.ToPoint, extendedLeftSide.ToPoint),
                 Tuple.Create(changedOpening.RightLine.FromPoint, extendedRightSide.FromPoint),

@@ -154,7 +154,7 @@ Public Class frmBrowseConTypes
             ' Thumbnails are keyed by the type's guid string, and each guid gets only one
             ' thumbnail here. UpdateListItem replaces an existing one.
             If imgList.Images.ContainsKey([ctype].guid.ToString) = False Then
-                Dim img = Libraries.HatchPattern.Thumbnail([ctype].HatchPattern, [ctype].HatchScale, [ctype].FillColor, [ctype].FillBkColor, [ctype].Thickness, [ctype].Thickness, True, [ctype].PenColor, 64, 64, Nothing)
+                Dim img = VelmeMex.Libraries.HatchPattern.Thumbnail([ctype].HatchPattern, [ctype].HatchScale, [ctype].FillColor, [ctype].FillBkColor, [ctype].Thickness, [ctype].Thickness, True, [ctype].PenColor, 64, 64, Nothing)
                 imgList.Images.Add([ctype].guid.ToString, img)
             End If
 
@@ -180,7 +180,7 @@ Public Class frmBrowseConTypes
     Private Sub UpdateListItem(t As Elements.ConstructionType)
         For Each mitem As ListViewItem In listCTypes.Items
             If mitem.Tag Is t Then
-                Dim img = Libraries.HatchPattern.Thumbnail(t.HatchPattern, t.HatchScale, t.FillColor, t.FillBkColor, t.Thickness, t.Thickness, True, Nothing, 64, 64, Nothing)
+                Dim img = VelmeMex.Libraries.HatchPattern.Thumbnail(t.HatchPattern, t.HatchScale, t.FillColor, t.FillBkColor, t.Thickness, t.Thickness, True, Nothing, 64, 64, Nothing)
                 ' The old image is removed before the new one is added under the same key, so the
                 ' item's ImageKey shows the new thumbnail.
                 If imgList.Images.ContainsKey(t.guid.ToString) Then imgList.Images.RemoveByKey(t.guid.ToString)
@@ -215,7 +215,7 @@ Public Class frmBrowseConTypes
         Document3D.Model.Entities.RemoveAll()
 
         If _cType IsNot Nothing Then
-            picHatch.Image = Libraries.HatchPattern.Thumbnail(_cType.HatchPattern, _cType.HatchScale, _cType.FillColor, _cType.FillBkColor, _cType.Thickness, _cType.Thickness, True, Nothing, 100, 100, Nothing)
+            picHatch.Image = VelmeMex.Libraries.HatchPattern.Thumbnail(_cType.HatchPattern, _cType.HatchScale, _cType.FillColor, _cType.FillBkColor, _cType.Thickness, _cType.Thickness, True, Nothing, 100, 100, Nothing)
 
             ConstructionTypeSketcher.AddConstructionType3D(Document3D, _cType, False)
 

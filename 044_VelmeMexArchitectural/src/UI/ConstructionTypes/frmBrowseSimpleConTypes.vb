@@ -73,7 +73,7 @@ Public Class frmBrowseSimpleConTypes
 
         ' The controller records only edits made after this point, so the initial selection is
         ' never undone.
-        _undoControler = New UndoController()
+        _undoControler = New UndoController("", "")
 
 
     End Sub
@@ -103,7 +103,8 @@ Public Class frmBrowseSimpleConTypes
     Private Sub InitiateCTypePropGrid()
         Me._xCTypePropGrid.Categorized = True
         _xCTypePropGrid.Initialize(New String() {"Code", "Name", "Thickness", "FillColor", "FillBkColor", "HatchPattern", "HatchScale"}, True, True)
-        _xCTypePropGrid.Properties("HatchPattern").EditorType = PropertiesGrid.EditorTypes.FillPattern
+        _xCTypePropGrid.Properties("HatchPattern").EditorType = PropertiesGrid.EditorTypes.Combobox
+        _xCTypePropGrid.Properties("HatchPattern").ComboBoxItems = Libraries.Hatches.SharedLib.HatchNames.Select(Function(n) New XComboItem(n, n)).ToList
     End Sub
 
     Private Function GetCurrentConTypes() As TSystem.ComponentModel.ExtendedList(Of Elements.ConstructionType)

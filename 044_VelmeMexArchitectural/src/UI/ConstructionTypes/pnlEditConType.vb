@@ -304,7 +304,7 @@ Public Class pnlEditConType
         End Get
     End Property
 
-    Public Overloads Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys)
+    Public Overloads Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
     Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
@@ -915,7 +915,7 @@ Public Class pnlEditConType
             ' thermal transmittance unit and W/m²K before being stored.
             Dim strProtoName As String = String.Format("{0}, {1}", selectedConstruction.Code, selectedConstruction.Name)
             Dim unit As Integer = _Units.Unit_ThermalTransmittance
-            Dim X_NearestU As Double = UnitConverter.Convert(selectedConstruction.U, unit, Unit_ThermalTransmittance.C_W_per_m2_K)
+            Dim X_NearestU As Double = UnitConverter.Convert(selectedConstruction.U, unit, Global.VelmeMex.Units.ThermalTransmittance.watt_per_m2_K)
 
             Dim changes As List(Of UndoableChange) = New List(Of UndoableChange)
             changes.Add(New UndoableChange(_ActiveConstructionType, "PrototypeNearestGuid", selectedConstruction.Guid.ToString, _ActiveConstructionType.PrototypeNearestGuid, Nothing, ""))

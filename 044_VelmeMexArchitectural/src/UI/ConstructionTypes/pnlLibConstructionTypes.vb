@@ -985,7 +985,7 @@ Public Class pnlLibConstructionTypes
 
 #End Region
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
 #Region "PANEL CTYPE"

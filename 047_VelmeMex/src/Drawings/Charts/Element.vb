@@ -30,6 +30,8 @@ Namespace Drawings.Charts
          Solid = 1
          Singlelined = 2
          Crosslined = 3
+          ''' <summary>Dotted fill.</summary>
+          Dot = 4
       End Enum
 
       Public ReadOnly Property BoundingBox() As Box

@@ -34,6 +34,7 @@ Namespace Drawings.Charts
             Circle
             Cross
             Ex
+            Square
         End Enum
         Public Shape As PointShapes = PointShapes.Circle
         Public VerticalProjectionDesc As String = ""
@@ -103,6 +104,17 @@ Namespace Drawings.Charts
                         Dim P4 As gPoint = P3.Polar(LEFT, 2 * _Radius)
                         FiguresGroup.AddFigure(Document.CreateLine(True, _PenColor, CType(PenWidth, Single), , P1, P3, _LineType))
                         FiguresGroup.AddFigure(Document.CreateLine(True, _PenColor, CType(PenWidth, Single), , P2, P4, _LineType))
+
+                    Case PointShapes.Square
+                        ' The outline of the square whose diagonals the Ex shape draws.
+                        Dim P1 As gPoint = _PointOnchart.Polar(UP, _Radius).Polar(LEFT, _Radius).TogPoint
+                        Dim P2 As gPoint = P1.Polar(RIGHT, 2 * _Radius)
+                        Dim P3 As gPoint = P2.Polar(DOWN, 2 * _Radius)
+                        Dim P4 As gPoint = P3.Polar(LEFT, 2 * _Radius)
+                        FiguresGroup.AddFigure(Document.CreateLine(True, _PenColor, CType(PenWidth, Single), , P1, P2, _LineType))
+                        FiguresGroup.AddFigure(Document.CreateLine(True, _PenColor, CType(PenWidth, Single), , P2, P3, _LineType))
+                        FiguresGroup.AddFigure(Document.CreateLine(True, _PenColor, CType(PenWidth, Single), , P3, P4, _LineType))
+                        FiguresGroup.AddFigure(Document.CreateLine(True, _PenColor, CType(PenWidth, Single), , P4, P1, _LineType))
 
                 End Select
 

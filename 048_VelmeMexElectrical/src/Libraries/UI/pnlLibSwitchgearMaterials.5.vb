@@ -224,9 +224,9 @@ Partial Public Class pnlLibSwitchgearMaterials
 
         ' Added Column Groups for Better Appearance
         If BreakDetailsGridColumnsIntoGroups Then
-            AddGroup(layout, "BasicData", " ", {"RatedValue", "MotorkW", "Ith1", "Ith2", "Im", "Size", "IsDINRailMounted",
+            Grids.AddGroup(layout, "BasicData", " ", {"RatedValue", "MotorkW", "Ith1", "Ith2", "Im", "Size", "IsDINRailMounted",
                                                 "DimensionBlock"}, Color.Snow, Nothing)
-            AddGroup(layout, "ManufacturerSpecific", Me("NearestCompanyCodes"),
+            Grids.AddGroup(layout, "ManufacturerSpecific", Me("NearestCompanyCodes"),
                      GetManufacturerColumns().ToArray(), Color.Snow, Nothing)
         End If
 

@@ -98,6 +98,12 @@ Partial Public Class pnlCoolingLoad
                 If flat IsNot Nothing Then Return New pnlViewCoolingLoadProfiles(_Project).WithFlat(flat)
             Case NodeType.ZoneSummary
                 Return New pnlCalculationResultsSummary(_Project)
+            Case NodeType.ZonePsychrometry
+                If flat IsNot Nothing Then
+                    Dim psychrometry As New pnlZonePsychrometry(_Project)
+                    psychrometry.SetFlat(flat)
+                    Return psychrometry
+                End If
             Case NodeType.AirConditionedRoom, NodeType.NonAirConditionedRoom
                 If room IsNot Nothing Then Return New pnlRoomSummary(_Project, AddressOf UpdateTreeLoads).WithRoom(room)
             Case NodeType.RoomExternalLoads

@@ -392,7 +392,7 @@ Partial Public Class pnlZonePsychrometry
         Get
             Dim nVc_fromRooms As Double = nVc_fromUser
             Dim nVoa_Value As Double = nVoa
-            Dim nVoa_M3s As Double = UnitConverter.Convert(nVoa, App.Units.Unit_AirFlowRate, Units.m3_s)
+            Dim nVoa_M3s As Double = UnitConverter.Convert(nVoa, activeProject.Units.Unit_AirFlowRate, Units.m3_s)
 
             ' Sensible outdoor-air load from the flow in m3/s and the outdoor to room difference;
             ' positive when outdoor air is warmer.
@@ -403,7 +403,7 @@ Partial Public Class pnlZonePsychrometry
 
     Private ReadOnly Property nOALH_C As Double
         Get
-            Dim nVoa_M3s As Double = UnitConverter.Convert(nVoa, App.Units.Unit_AirFlowRate, Units.m3_s)
+            Dim nVoa_M3s As Double = UnitConverter.Convert(nVoa, activeProject.Units.Unit_AirFlowRate, Units.m3_s)
             ' Latent counterpart using the humidity ratio difference; negative when outdoor air is
             ' drier than the room.
             Return Psychrometry.H_LatentHeatOfWater * (0.472 * nVoa_M3s) * (nOAW - nRMW) / 1000.0#

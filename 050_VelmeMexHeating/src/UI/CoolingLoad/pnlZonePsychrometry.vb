@@ -28,12 +28,12 @@ Partial Public Class pnlZonePsychrometry
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents LabelFrictionLossExpressedAsTemperatureRise As Label
-    Friend WithEvents LabelHeatLossExpressedAsTemperatureRise1 As Label
+    Friend WithEvents LabelFrictionLossExpressedAsTemperatureRise As System.Windows.Forms.Label
+    Friend WithEvents LabelHeatLossExpressedAsTemperatureRise1 As System.Windows.Forms.Label
     Friend WithEvents pnlEmpty As Panel
-    Friend WithEvents LabelExclamation As Label
-    Friend WithEvents LabelInformation As Label
-    Friend WithEvents NumericUpDown120 As NumericUpDown
+    Friend WithEvents LabelExclamation As System.Windows.Forms.Label
+    Friend WithEvents LabelInformation As System.Windows.Forms.Label
+    Friend WithEvents NumericUpDown120 As System.Windows.Forms.NumericUpDown
     Friend WithEvents ChartAndSplitter As SplitContainer
     Friend WithEvents vd As VectorDraw.Professional.Control.VectorDrawBaseControl
     Friend WithEvents GridAndListbox As SplitContainer
@@ -43,13 +43,13 @@ Partial Public Class pnlZonePsychrometry
     Friend WithEvents GridChartSegments As Infragistics.Win.UltraWinGrid.UltraGrid
     Friend WithEvents ListBox1 As ListBox
     Friend WithEvents pnlReatCoilDT As Panel
-    Friend WithEvents LabelReheatDT As Label
-    Friend WithEvents LabelUnitTemperature7 As Label
-    Friend WithEvents NumericUpDown5 As NumericUpDown
-    Friend WithEvents LabelReheatAsPercent As Label
-    Friend WithEvents LabelUnitPercent7 As Label
-    Friend WithEvents NumericUpDown12 As NumericUpDown
-    Friend WithEvents Label1 As Label
+    Friend WithEvents LabelReheatDT As System.Windows.Forms.Label
+    Friend WithEvents LabelUnitTemperature7 As System.Windows.Forms.Label
+    Friend WithEvents NumericUpDown5 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents LabelReheatAsPercent As System.Windows.Forms.Label
+    Friend WithEvents LabelUnitPercent7 As System.Windows.Forms.Label
+    Friend WithEvents NumericUpDown12 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label1 As System.Windows.Forms.Label
 
     ''' <summary>
     ''' Declared with Implements so that a handler attached through a VelmeMex.Undo.IDataChanger

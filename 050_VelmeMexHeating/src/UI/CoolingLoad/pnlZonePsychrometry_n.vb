@@ -84,23 +84,17 @@ Partial Public Class pnlZonePsychrometry : Inherits System.Windows.Forms.UserCon
 
 #Region "IDataChanger"
 
-    Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 
 
 #End Region
 
 #Region " IRaisesGenericEvent "
-    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 #End Region
 
 #Region "ToolSet"
 
-    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
 
-    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
-    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
 
-    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
     ''' <summary>
     ''' Gets the toolset
@@ -221,7 +215,7 @@ Partial Public Class pnlZonePsychrometry : Inherits System.Windows.Forms.UserCon
 
         ' This call is required by the designer.
         InitializeComponent()
-        SetFont(Me, True)
+        Fonts.SetFont(Me, True)
         ' Add any initialization after the InitializeComponent() call.
         activeProject = project
         SetIcons()

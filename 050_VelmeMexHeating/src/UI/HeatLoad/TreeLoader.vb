@@ -42,7 +42,7 @@ Namespace UI.HeatLoad
             Dim allRooms = project.Rooms
             Dim allRoomsHeated As List(Of Room) = allRooms.Where(Function(r) r.ArchRoom.IsHeated).ToList
 
-            Dim flatNode As TreeNode = buildingNode.AddNode(Key:=$"{flat.guid}", Text:=GetNodeNameAndHeatLoad(flat), ImageKey:="Flat", tag:=flat)
+            Dim flatNode As TreeNode = buildingNode.AddNode(name:=$"{flat.guid}", Text:=GetNodeNameAndHeatLoad(flat), ImageKey:="Flat", tag:=flat)
             For Each f As Floor In project.Building.Floors
                 Dim floor = f
                 ' A floor node is created only when this flat has at least one heated room on that
@@ -54,10 +54,10 @@ Namespace UI.HeatLoad
                     Dim key As Tuple(Of Flat, Floor) = Tuple.Create(flat, floor)
                     ' The key joins both guids, because the same floor appears under every flat
                     ' that has heated rooms on it.
-                    Dim floorNode As TreeNode = flatNode.AddNode(Key:=$"{flat.guid}-{floor.guid}", Text:=GetNodeNameAndHeatLoad(key), ImageKey:="Floor", tag:=key)
+                    Dim floorNode As TreeNode = flatNode.AddNode(name:=$"{flat.guid}-{floor.guid}", Text:=GetNodeNameAndHeatLoad(key), ImageKey:="Floor", tag:=key)
 
                     For Each room As Room In roomsFlatFloor
-                        Dim roomNode As TreeNode = floorNode.AddNode(Key:=$"{room.guid}", Text:=GetNodeNameAndHeatLoad(room), ImageKey:="Room", tag:=room.ArchRoom)
+                        Dim roomNode As TreeNode = floorNode.AddNode(name:=$"{room.guid}", Text:=GetNodeNameAndHeatLoad(room), ImageKey:="Room", tag:=room.ArchRoom)
                         ' Every node gets an explicit colour: green marks a manually calculated
                         ' room, and black marks all others.
                         If room.QNMode = CentralHeating.RoomCalculationMode.Manually Then
@@ -196,7 +196,7 @@ Namespace UI.HeatLoad
         End Property
 
         Private Function GetUnheatedSpacesNode() As TreeNode
-            Dim node As TreeNode = Treeview.GetTreeNode(Key:="Unheated", Text:=SimpleLocalization.L("Unheated spaces", "Μη θερμαινόμενοι χώροι"), ImageKey:="FlatUnHeated", tag:="UnheatedSpaces")
+            Dim node As TreeNode = Treeview.GetTreeNode(name:="Unheated", Text:=SimpleLocalization.L("Unheated spaces", "Μη θερμαινόμενοι χώροι"), ImageKey:="FlatUnHeated", tag:="UnheatedSpaces")
             ' These are architectural rooms taken from the building. The bu value comes from the
             ' matching heating room returned by GetRoomsOf.
             Dim unHeatedSpaces As List(Of VelmeMex.Architectural.Elements.Room) = project.Building.Rooms.Where(Function(r) Not r.IsHeated).ToList
@@ -204,7 +204,7 @@ Namespace UI.HeatLoad
 
             node.Nodes.AddRange(unHeatedSpaces.Select(Function(u)
                                                           Dim room = project.GetRoom(u)
-                                                          Return Treeview.GetTreeNode(Key:=$"{u.Guid}", Text:=$"{u.Name} (bu={room.Bu:N1})", ImageKey:="RoomUnHeated", tag:=u)
+                                                          Return Treeview.GetTreeNode(name:=$"{u.Guid}", Text:=$"{u.Name} (bu={room.Bu:N1})", ImageKey:="RoomUnHeated", tag:=u)
                                                       End Function).ToArray)
 
             Return node

@@ -1,7 +1,6 @@
 Imports VelmeMex.Architectural
 Imports VelmeMex.Applications.WindowsForms
 Imports VelmeMex.WindowsForms
-Imports VelmeMex.WindowsForms.IReceivesActions
 Imports Infragistics.Win
 Imports VelmeMex.Architectural.Elements
 Imports VelmeMex.Imaging
@@ -122,7 +121,7 @@ Partial Public Class pnlRoom
     ' The field holds whatever the project returns for the argument. That object is the "Room"
     ' datasource and the one recalculated in UpdateHeatLoad. The sub-panels below receive the
     ' argument as passed.
-    Me.room = project.GetRoom(room)
+    Me.room = project.GetRoom(room.ArchRoom)
     Me.pnlRoomSurfaces.SetRoom(room)
     Me.pnlRoomThermalBridges.SetRoom(room)
     UpdateControls()

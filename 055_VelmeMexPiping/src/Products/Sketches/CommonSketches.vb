@@ -6,6 +6,13 @@ Namespace Products.Sketches
     ''' which has a Case Else.
     ''' </summary>
     Public Class CommonSketches
+        Inherits Drawings.CommonSketches
+
+        ''' <summary>The thread points of the products' common sketches (see VelmeMex.Products.Sketches).</summary>
+        Public Shared Function InsertThreadPointsAcrossSegment_NEW(pA As Geometry.Point, pB As Geometry.Point, P As Double) As List(Of Geometry.Point)
+            Return VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(pA, pB, P)
+        End Function
+
         ''' <summary>
         ''' Creates the PVC_U pipes parameters.
         ''' </summary>

@@ -3,6 +3,7 @@ Imports VelmeMex.Geometry
 Imports VectorDraw.Geometry
 Imports VectorDraw.Professional.Constants
 Imports VectorDraw.Professional.vdObjects
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches
 

@@ -6,6 +6,7 @@ Imports VectorDraw.Geometry
 Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches
     Partial Public Class PipeAccessorySketches

@@ -14,6 +14,7 @@ Imports VelmeMex.Piping.PipingFittings.Standards.BW
 Imports VelmeMex.Piping.PipingFittings.Standards.ASTM
 Imports VelmeMex.Piping.PipingFittings.Standards.JIS
 Imports VelmeMex.Piping.PipingFittings
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches
     Partial Public Class PipeAccessorySketches

@@ -5,6 +5,7 @@ Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdPrimaries
 Namespace Products.Sketches
 Partial Public Class PipeAccessorySketches
+    Inherits CommonSketches
 
 #Region "    Arrows "
 

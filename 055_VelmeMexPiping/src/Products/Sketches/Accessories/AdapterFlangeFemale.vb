@@ -5,6 +5,7 @@ Imports VelmeMex.Products
 Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Geometry
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 
 Namespace Products.Sketches.Accessories

@@ -12,6 +12,7 @@ Imports VelmeMex.DataTypes
 Imports VelmeMex.Piping.Products.ModelConnection
 Imports VelmeMex.Drawings.CommonSketches
 Imports VelmeMex.Piping.Products.Sketches
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches.Accessories
 

@@ -8,6 +8,7 @@ Imports VelmeMex.Drawings.CommonSketches
 Imports VelmeMex.Piping.Products.ModelConnection
 Imports VectorDraw.Professional.Constants.VdConstLineWeight
 Imports VelmeMex.Piping.Products.ModelConnection.Directions
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches.Accessories
     ''' <summary>

@@ -5,6 +5,7 @@ Imports VectorDraw.Geometry
 Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches.Accessories
 

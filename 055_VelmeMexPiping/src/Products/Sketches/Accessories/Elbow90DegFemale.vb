@@ -11,6 +11,7 @@ Imports VelmeMex.Piping.Products.ModelConnection.PipeDNViewUnits
 Imports VelmeMex.Piping.Products.Accessories
 Imports VelmeMex.VectorDrawExtension
 Imports VelmeMex.Drawings
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 
 Namespace Products.Sketches.Accessories

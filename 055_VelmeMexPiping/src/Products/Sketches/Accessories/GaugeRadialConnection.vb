@@ -6,6 +6,7 @@ Imports VelmeMex.TSystem.ComponentModel
 Imports VectorDraw.Geometry
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches.Accessories
 

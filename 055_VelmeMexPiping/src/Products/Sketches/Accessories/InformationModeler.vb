@@ -17,6 +17,7 @@ Namespace Products.Sketches.Accessories
 ''' scale them for drawing.
 ''' </summary>
 Public MustInherit Class InformationModeler
+    Inherits PipeAccessorySketches
     Protected AccessoryModel As PipeAccessoryModel
     ''' <summary>
     ''' Returns the figures for one accessory in the given document. The render mode, colour,

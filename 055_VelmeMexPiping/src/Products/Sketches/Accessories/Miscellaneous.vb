@@ -17,6 +17,7 @@ Imports VelmeMex.Piping.Elements
 Imports VelmeMex.Serialization
 Imports VelmeMex.TSystem.Utils
 Imports VelmeMex.TSystem.ComponentModel
+Imports Vertex = VelmeMex.Geometry.Vertex
 Namespace Products.Sketches.Accessories
 
     Public Class FilterMagnetic

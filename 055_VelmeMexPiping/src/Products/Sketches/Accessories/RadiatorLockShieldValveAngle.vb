@@ -9,6 +9,7 @@ Imports VectorDraw.Professional
 Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches.Accessories
   ''' <summary>

@@ -7,6 +7,7 @@ Imports VectorDraw.Geometry
 Imports VectorDraw.Professional
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches.Accessories
 

@@ -4,6 +4,7 @@ Imports VelmeMex.Drawings
 Imports VelmeMex.Piping.Universal
 Imports VectorDraw.Professional.vdObjects
 Imports VelmeMex.TSystem.ComponentModel
+Imports Vertex = VelmeMex.Geometry.Vertex
 
 Namespace Products.Sketches.Accessories
 ''' <summary>
