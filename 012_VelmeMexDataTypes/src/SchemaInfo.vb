@@ -184,7 +184,7 @@ Public Class SchemaInfo
     ''' Returns the cached instance when an equal one exists, otherwise caches and returns the
     ''' new one. The result is shared by every wrapper built with the same settings.
     ''' </summary>
-    Public Shared Function GetSchemaInfo(defaultValue As Object,
+    Public Shared Function GetSchemaInfo(Optional defaultValue As Object = Nothing,
         Optional symbol As String = "",
         Optional Format As String = "",
         Optional Min As Decimal = Decimal.MinValue,

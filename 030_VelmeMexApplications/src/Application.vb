@@ -8,7 +8,7 @@ Imports VelmeMex.Serialization
 ''' <summary>
 ''' Base for each program; one instance is registered with SetInstance and read through Current.
 ''' </summary>
-Public MustInherit Class Application
+Partial Public MustInherit Class Application
 
     Public MustOverride ReadOnly Property ProductUrl As String
     Public MustOverride ReadOnly Property MyDocumentsProjectsSubfolder As String

@@ -17,6 +17,10 @@ Public Enum IDs
     TiTool = 33
     e54 = 54
     e59 = 59
+    ''' <summary>Programs of the family that the piping part tells apart (pricing, ducted fan coil units, building energy sessions).</summary>
+    Timologisi = 34
+    Ducted_Fan_Coil_Units = 35
+    BERSessionSystem = 36
 End Enum
 
 ''' <summary>

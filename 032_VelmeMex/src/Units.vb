@@ -89,6 +89,7 @@ Public Class Units
 					o.Add(2401, "lit/h")
 					o.Add(2402, "lit/min")
 					o.Add(2403, "lit/s")
+					o.Add(2404, "m³/h")
 					o.Add(1002, "Drachmas")
 					o.Add(1001, "EURO")
 					o.Add(1601, "kg/m³")
@@ -874,7 +875,7 @@ Public Class Units
 		End Function
 
 		''' <summary>
-		''' The base is liters per hour: 2 l/s = 7200 l/h, and 7200 l/h = 120 l/min.
+		''' The base is liters per hour: 2 l/s = 7200 l/h, and 7200 l/h = 120 l/min = 7.2 m³/h.
 		''' </summary>
 		Public Shared Function ConvertCircuitWaterFlowRate(ByVal nValue As Double, ByVal FromUnit As Integer, ByVal ToUnit As Integer) As Double
 			Dim baseValue As Double = 0
@@ -886,6 +887,8 @@ Public Class Units
 					baseValue = nValue * 60
 				Case CircuitWaterFlowRate.liters_per_second
 					baseValue = nValue * 3600
+				Case CircuitWaterFlowRate.m3_per_h
+					baseValue = nValue * 1000
 			End Select
 			Select Case ToUnit
 				Case CircuitWaterFlowRate.liters_per_hour
@@ -894,6 +897,8 @@ Public Class Units
 					result = baseValue / 60
 				Case CircuitWaterFlowRate.liters_per_second
 					result = baseValue / 3600
+				Case CircuitWaterFlowRate.m3_per_h
+					result = baseValue / 1000
 			End Select
 			Return result
 		End Function
@@ -1993,6 +1998,8 @@ Public Class Units
 		liters_per_hour = Categories.CircuitWaterFlowRate + 1
 		liters_per_minute
 		liters_per_second
+		''' <summary>Cubic metres per hour (valve Kv values are given in m³/h).</summary>
+		m3_per_h
 	End Enum
 
 	Public Enum Velocity
@@ -2019,7 +2026,34 @@ Public Class Units
 		psi
 		mbar
 		mmWS
+		''' <summary>Millimetres of water column (as mmWS).</summary>
+		mmH2O = mmWS
 	End Enum
+	''' <summary>
+	''' The base unit of a measure, by the measure's name (the unit values are kept in).
+	''' </summary>
+	Public Enum Measures
+		Length = Global.VelmeMex.Units.Length.meter
+		WaterFlowRate = Global.VelmeMex.Units.WaterFlowRate.m3_per_hour
+	End Enum
+	''' <summary>
+	''' The length units by use: lengths in metres, small lengths (dimensions) in millimetres.
+	''' </summary>
+	Public Enum eUnitType
+		Length = Global.VelmeMex.Units.Length.meter
+		LengthSmall = Global.VelmeMex.Units.Dimensions.mm
+	End Enum
+	''' <summary>
+	''' Units named by the quantity and its SI expression.
+	''' </summary>
+	Public Class UnitQuantity
+		Public Enum Number
+			''' <summary>Cubic metres per 3600 s: m³/h.</summary>
+			Water_VolumeFlowRate_m3Per3600s = Global.VelmeMex.Units.WaterFlowRate.m3_per_hour
+			''' <summary>Kilopascal.</summary>
+			Water_PressureDrop_kPa = Global.VelmeMex.Units.WaterPressureDrop.kPa
+		End Enum
+	End Class
 	Public Enum Length
 		meter = Categories.Length + 1
 		feet

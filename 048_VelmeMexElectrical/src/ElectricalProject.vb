@@ -210,7 +210,7 @@ Public Class ElectricalProject
         'Γενική απόφαση 
         ElectricalSettings.MVStandard = MediumVoltageStandard.IEC60502_2 '1.0.2 και μετα
 
-        Dim defaultSettings = Reports.Settings.Load()
+        Dim defaultSettings = VelmeMex.Reports.Settings.Load()
         'Copy the Reports Settings into the Project
         CopyUtil.Copy(defaultSettings, Me.ReportSettings)
 

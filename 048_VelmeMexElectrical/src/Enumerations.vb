@@ -63,3 +63,11 @@ Public Enum NodeTypeID
     Feeder = 7
     Cable = 8
 End Enum
+
+''' <summary>The phases a distribution node is fed with; the values are the numbers of phases.</summary>
+Public Enum DistributionNodePhases
+    ''' <summary>Direct current (PV strings, batteries, MPPTs): nodes of no phase.</summary>
+    Continuous = 0
+    One = 1
+    Three = 3
+End Enum

@@ -63,22 +63,22 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
 
         ' A missing or empty VERSION table is reported as WasNewerConstructionApp, not as an old
         ' database.
-        If Not ProjectData.Tables.Contains("VERSION") OrElse ProjectData.Tables("VERSION").Rows.Count = 0 Then Return Projects.ProjectConversionError.WasNewerConstructionApp
+        If Not ProjectData.Tables.Contains("VERSION") OrElse ProjectData.Tables("VERSION").Rows.Count = 0 Then Return Projects.ProjectConversionError.WrongApplication
 
         Dim verRow = ProjectData.Tables("VERSION").Rows(0)
 
         ' Only APPLICATION_ID 1 or the running application's own Id is accepted.
-        If CInt(verRow("APPLICATION_ID")) <> 1 AndAlso CInt(verRow("APPLICATION_ID")) <> VelmeMex.Applications.Application.Current.Id Then Return Projects.ProjectConversionError.WasNewerConstructionApp
+        If CInt(verRow("APPLICATION_ID")) <> 1 AndAlso CInt(verRow("APPLICATION_ID")) <> VelmeMex.Applications.Application.Current.Id Then Return Projects.ProjectConversionError.WrongApplication
 
         ' Only Major and Minor are compared. For example, 12.9 returns WasOlderDB, while 13.0 and
         ' later pass.
         Dim tmpVersion As New Version(CInt(verRow("Major")), CInt(verRow("Minor")), 0, 0)
 
         If tmpVersion < SUPPORTED_VERSION Then
-            Return Projects.ProjectConversionError.WasOlderDB
+            Return Projects.ProjectConversionError.NotSupportedVersion
         End If
 
-        Return Projects.ProjectConversionError.None
+        Return Projects.ProjectConversionError.NoError
     End Function
 
     Private Overloads Function TimeStamp(Optional LowerDashes As Boolean = False) As String
@@ -96,7 +96,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
 
         Dim errorMessage = CheckDBToConvert()
 
-        If errorMessage <> Projects.ProjectConversionError.None Then Throw (New Projects.ProjectConversionException("ERROR converting project", errorMessage))
+        If errorMessage <> Projects.ProjectConversionError.NoError Then Throw (New Projects.ProjectConversionException("ERROR converting project", errorMessage))
 
         Dim row As DataRow = GetDataRow(ProjectData.Tables("Projects"), ProjectIDField & " = " & projectID, False)
         ' This changes the source row itself, so AddBase later copies the same COMMENT, including
@@ -977,7 +977,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
     ''' </summary>
     Private ReadOnly Property GetTransformerDetail(ByVal TableID As Integer, ByVal ProductID As Integer, ByVal project As ElectricalProject) As TransformerModel
         Get
-            Dim library As ProductsLibrary = Manager.Instance.GetCachedLibrary(Categories.ElectricalTransformers, LibraryType.Default, New Units())
+            Dim library As ProductsLibrary = Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.ElectricalTransformers, LibraryType.Default, New Units())
 
             Dim modelTable As TransformerTable = project.Transformers.GetItem(Function(item As TransformerTable) item.TableID = TableID)
 

@@ -45,13 +45,20 @@ Public Class Skeleton
     ''' </summary>
     Public Function skeleton() As Boolean
         _Faces = Nothing
+        FailureReason = ""
         If _Edges Is Nothing OrElse _Edges.Count < 3 Then Return False
         Try
             Return Compute()
         Catch ex As Exception
+            FailureReason = ex.Message
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Why the last skeleton() call gave no skeleton; empty when it gave one.
+    ''' </summary>
+    Public Property FailureReason As String = ""
 
     Public Function GetOutputFaces() As IEnumerable(Of OutputFace)
         If _Faces Is Nothing Then Return New List(Of OutputFace)
@@ -86,7 +93,7 @@ Public Class Skeleton
 
         While polygons.Any
             guard += 1
-            If guard > 20 * n * n + 100 Then Return False
+            If guard > 20 * n * n + 100 Then FailureReason = "The wavefront did not shrink to nothing." : Return False
             ' Polygons reduced to two vertices close with a ridge between them.
             For Each pl In polygons.Where(Function(p) p.Count <= 2).ToList
                 If pl.Count = 2 Then
@@ -112,13 +119,16 @@ Public Class Skeleton
                         For j = 0 To c - 1
                             Dim x = pl(j), y = pl((j + 1) Mod c)
                             If x Is v OrElse y Is v Then Continue For
+                            If y Is pl((i + c - 1) Mod c) Then Continue For
                             Dim ts = SplitEventTime(v, x, y, time)
-                            If ts < bestT - Eps Then bestT = ts : bestPoly = pl : bestI = i : bestSplitJ = j
+                            ' At the same height a split goes before an edge event, so a reflex
+                            ' vertex that reaches a vertex is handled as one event.
+                            If ts < bestT - Eps OrElse (ts <= bestT + Eps AndAlso bestSplitJ < 0 AndAlso ts < Double.MaxValue) Then bestT = Math.Min(ts, bestT) : bestPoly = pl : bestI = i : bestSplitJ = j
                         Next
                     End If
                 Next
             Next
-            If bestPoly Is Nothing OrElse Double.IsInfinity(bestT) OrElse bestT = Double.MaxValue Then Return False
+            If bestPoly Is Nothing OrElse Double.IsInfinity(bestT) OrElse bestT = Double.MaxValue Then FailureReason = "No event left for a polygon of " & polygons.First.Count & " vertices at height " & time : Return False
 
             ' Everything moves to the event's height.
             Dim dt = bestT - time
@@ -148,7 +158,14 @@ Public Class Skeleton
                 EndVertex(vI, time)
                 Dim n1 = NewVertex(vI.P, time, vI.EdgeA, f)
                 Dim n2 = NewVertex(vI.P, time, f, vI.EdgeB)
-                Dim iv = bestI, iy = (bestSplitJ + 1) Mod cnt
+                Dim iv = bestI, iy = (bestSplitJ + 1) Mod cnt, iy2 = iy
+                If Math.Abs(y.P(0) - vI.P(0)) < 0.000001 AndAlso Math.Abs(y.P(1) - vI.P(1)) < 0.000001 Then
+                    ' Vertex event: the reflex vertex meets the vertex y, which ends here too. The
+                    ' first part then goes on with y's outgoing edge, after y.
+                    EndVertex(y, time)
+                    n1 = NewVertex(vI.P, time, vI.EdgeA, y.EdgeB)
+                    iy = (iy + 1) Mod cnt
+                End If
                 Dim poly1 As New List(Of WVertex) From {n1}
                 Dim k = iy
                 While k <> iv
@@ -156,7 +173,7 @@ Public Class Skeleton
                 End While
                 Dim poly2 As New List(Of WVertex) From {n2}
                 k = (iv + 1) Mod cnt
-                While k <> iy
+                While k <> iy2
                     poly2.Add(bestPoly(k)) : k = (k + 1) Mod cnt
                 End While
                 polygons.Remove(bestPoly)
@@ -167,7 +184,7 @@ Public Class Skeleton
         _Faces = New List(Of OutputFace)
         For i = 0 To n - 1
             Dim face = BuildFace(i)
-            If face Is Nothing Then _Faces = Nothing : Return False
+            If face Is Nothing Then _Faces = Nothing : FailureReason = "The face of edge " & i & " does not close." : Return False
             _Faces.Add(New OutputFace With {.Points = face, .Edge = _Edges(i)})
         Next
         Return True
@@ -221,7 +238,9 @@ Public Class Skeleton
         Dim d = _D(f)
         Dim sHit = (hit(0) - xs(0)) * d(0) + (hit(1) - xs(1)) * d(1)
         Dim sEnd = (ys(0) - xs(0)) * d(0) + (ys(1) - xs(1)) * d(1)
-        If sHit < 0.000001 OrElse sHit > sEnd - 0.000001 Then Return Double.MaxValue
+        ' A hit on the end vertex y counts (a vertex event); one on the start x is the end of the
+        ' wavefront edge before, and is found there.
+        If sHit < 0.000001 OrElse sHit > sEnd + 0.000001 Then Return Double.MaxValue
         Return t
     End Function
 

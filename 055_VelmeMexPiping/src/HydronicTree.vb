@@ -10,6 +10,7 @@ Imports VelmeMex.Architectural.Elements
 Imports VelmeMex.Undo
 Imports VelmeMex.Products
 Imports VelmeMex.TSystem.ComponentModel
+Imports Debug = System.Diagnostics.Debug
 
 #End Region
 

@@ -23,6 +23,7 @@ Imports VelmeMex.WindowsForms.Localization
 Imports VelmeMex.Piping.Imaging.Drawings
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.WindowsForms.Toolsets
+Imports Categories = VelmeMex.Products.Categories
 
 Public Class PipeSettings
     Implements DataTypes.ISerializable
@@ -680,11 +681,11 @@ Public Class PipeSettings
             _TagPipeMinLength.Value = Value
         End Set
     End Property
-    Public Property PipeSketchType() As Drawings.Anchors.PipeSketchType
+    Public Property PipeSketchType() As Global.VelmeMex.Piping.PipeSketchType
         Get
-            Return CType(_PipeSketchType.Value, Drawings.Anchors.PipeSketchType)
+            Return CType(_PipeSketchType.Value, Global.VelmeMex.Piping.PipeSketchType)
         End Get
-        Set(ByVal Value As Drawings.Anchors.PipeSketchType)
+        Set(ByVal Value As Global.VelmeMex.Piping.PipeSketchType)
             _PipeSketchType.Value = Value
         End Set
     End Property

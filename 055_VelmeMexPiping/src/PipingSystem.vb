@@ -136,8 +136,8 @@ Public Class PipingSystem
             Dim locStr As New Localization.LocalizedStrings(Localization.ResourceFiles.LoadLocalizedObjectInfo(Me.ResourceFile, Applications.Application.Current.Language), Me.ResourceFile)
             ' The lookup key is built from SystemType, so the text changes as soon as the system
             ' type does.
-            Dim mainLangStr As String = locStr.LocalizedString(Utilities.StringFormat("SystemTypes.{0}", SystemType))
-            Dim evalRetval As String = locStr.LocalizedString(Utilities.StringFormat("SystemTypes.{0}", SystemType))
+            Dim mainLangStr As String = locStr.LocalizedString(String.Format("SystemTypes.{0}", SystemType))
+            Dim evalRetval As String = locStr.LocalizedString(String.Format("SystemTypes.{0}", SystemType))
             Return evalRetval
         End Get
     End Property
@@ -336,6 +336,11 @@ Public Class PipingSystem
 
         CompressionMaleThread
 
+        ''' <summary>Other names: male and female adapters and union fittings are the thread adapters and the compression (union) fittings.</summary>
+        MaleAdapter = AdapterMaleThread
+        FemaleAdapter = AdapterFemaleThread
+        MaleUnivFitting = CompressionMaleThread
+        FemaleUnivFitting = CompressionFemaleThread
     End Enum
 
     ''' <summary>
@@ -765,7 +770,7 @@ Public Class PipingSystem
 
         ' The library is fetched once per call, before the loop. CType throws InvalidCastException
         ' if the cached library is not a PipeAccessoriesLibrary.
-        Dim pipeAccessoriesLib = CType(VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, Libraries.LibraryType.StandardComponent, units), Products.PipeAccessoriesLibrary)
+        Dim pipeAccessoriesLib = CType(VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.StandardComponent, units), Products.PipeAccessoriesLibrary)
 
         For Each fitType In fitTypes
 

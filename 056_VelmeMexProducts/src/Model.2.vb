@@ -253,6 +253,8 @@ Public Enum Categories
     AccessoriesProductsCategory = PipeAccessories
     PipeAccessory = PipeAccessories
     Pumps = CirculatorPumps
+    PipeAcessories = PipeAccessories
+    PipingSystemAccessories = PipeAccessories
 End Enum
 
 Namespace Pricing

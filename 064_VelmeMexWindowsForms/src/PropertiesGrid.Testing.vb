@@ -35,7 +35,7 @@ Partial Public Class PropertiesGrid
     ''' The categories and properties with their values, one a line, indented by level (see
     ''' Infragistics.UltraTree.GetTextualRepresentation).
     ''' </summary>
-    Public Function GetTextualRepresentation(Optional options As PropertyGridStringificationOptions = Nothing) As String
+    Public Function GetTextualRepresentation(Optional options As Global.VelmeMex.WindowsForms.Infragistics.PropertyGridStringificationOptions = Nothing) As String
         Return Infragistics.UltraTree.GetTextualRepresentation(ultraTree1, options)
     End Function
 
@@ -52,7 +52,7 @@ Partial Public Class PropertiesGrid
     ''' </summary>
     Public Sub ValidateNonEmptyProperties()
         Dim empty As New List(Of String)
-        For Each node As UltraTreeNode In AllNodes(ultraTree1.Nodes)
+        For Each node As UltraTreeNode In AllNodes()
             Dim pd = TryCast(node.Tag, PropData)
             If pd Is Nothing OrElse pd.EditorType = EditorTypes.SubObject Then Continue For
             Dim value = node.Cells("Value").Value
@@ -60,13 +60,4 @@ Partial Public Class PropertiesGrid
         Next
         If empty.Count > 0 Then Throw New InvalidOperationException("Properties without a value: " & String.Join(", ", empty))
     End Sub
-
-    Private Shared Iterator Function AllNodes(nodes As TreeNodesCollection) As IEnumerable(Of UltraTreeNode)
-        For Each n As UltraTreeNode In nodes
-            Yield n
-            For Each c In AllNodes(n.Nodes)
-                Yield c
-            Next
-        Next
-    End Function
 End Class

@@ -62,7 +62,7 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTabControlBase TabControl { get; internal set; }
         public int Index { get { return TabControl == null ? -1 : TabControl.Tabs.IndexOf(this); } }
         public bool Selected { get { return TabControl != null && TabControl.SelectedTab == this; } set { if (value && TabControl != null) TabControl.SelectedTab = this; } }
-        public bool Active { get { return Selected; } }
+        public bool Active { get { return Selected; } set { Selected = value; } }
         public void Close() { Visible = false; }
         public void EnsureTabInView() { }
         public override string ToString() { return Text; }

@@ -166,7 +166,9 @@ namespace VectorDraw.Professional.vdObjects
             get { return DimStyles.FindName("Standard") ?? DimStyles.FirstOrDefault() ?? DimStyles.Add("Standard"); }
         }
 
-        public vdTextStyle ActiveTextStyle { get { return TextStyles.Standard; } }
+        private vdTextStyle _activeTextStyle;
+        /// <summary>The text style new texts take: the one set, else Standard.</summary>
+        public vdTextStyle ActiveTextStyle { get { return _activeTextStyle ?? TextStyles.Standard; } set { _activeTextStyle = value; } }
 
         public event DrawAfterEventHandler OnDrawAfter;
         public event ActionEndEventHandler ActionEnd;

@@ -35,6 +35,8 @@ namespace VectorDraw.Professional.vdObjects
         public short ColorIndex { get; set; } = -1;
 
         public void SetColorIndex(short i) { ColorIndex = i; }
+        /// <summary>A new colour with the same colour and flags.</summary>
+        public object Clone() { return new vdColor(this); }
         public void CopyFrom(vdColor c) { if (c != null) { _color = c._color; IsForGround = c.IsForGround; ByLayer = c.ByLayer; ByBlock = c.ByBlock; AlphaBlending = c.AlphaBlending; ColorIndex = c.ColorIndex; } }
         public override string ToString() { return IsForGround ? "Foreground" : ByLayer ? "ByLayer" : ByBlock ? "ByBlock" : _color.Name; }
     }

@@ -20,5 +20,7 @@ Public Enum PropertyCategory
 	<LocalizedTexts("Other", "Λοιπά")> Rest
 	<LocalizedTexts("Analysis", "Ανάλυση")> Analysis
 	<LocalizedTexts("Drawing", "Σχέδιο")> Drawing
+	<LocalizedTexts("Inscriptions", "Επιγραφές")> Inscriptions
+	<LocalizedTexts("Specific data", "Ειδικά δεδομένα")> _03_Specific
 End Enum
 End Namespace

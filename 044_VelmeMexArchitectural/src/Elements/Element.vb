@@ -327,6 +327,16 @@ Public MustInherit Class Element
 
 #Region "Methods"
     ''' <summary>
+    ''' The element's rotation about the vertical axis, in radians: its Angle (in degrees) for
+    ''' the elements that have one, 0 for the elements that are never turned.
+    ''' </summary>
+    Public Overridable Function GetRotationAngleRad() As Double
+        Dim angleProperty = Me.GetType().GetProperties().FirstOrDefault(Function(p) p.Name = "Angle" AndAlso p.PropertyType Is GetType(Double) AndAlso p.GetIndexParameters().Length = 0)
+        If angleProperty Is Nothing Then Return 0
+        Return CDbl(angleProperty.GetValue(Me)) * System.Math.PI / 180
+    End Function
+
+    ''' <summary>
     ''' Rebuilds the derived state (bounding box, grips, snap points) from the stored geometry.
     ''' </summary>
     Public Overridable Sub UpdateGeometry(Optional Args As Object = Nothing)

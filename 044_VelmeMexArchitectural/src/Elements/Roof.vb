@@ -252,6 +252,24 @@ Public Class Roof
         VolumePolyface = GetVolumePolyface()
     End Sub
 
+    ''' <summary>
+    ''' The absolute height of the roof's base (AbsoluteBottom). Setting it raises or lowers the
+    ''' whole roof, outlines and faces, by the difference.
+    ''' </summary>
+    Public Property Elevation As Double
+        Get
+            Return AbsoluteBottom
+        End Get
+        Set(value As Double)
+            Dim dz = value - AbsoluteBottom
+            If dz = 0 Then Exit Property
+            InputPolyline.AddZ(dz)
+            OffsetPolyline.AddZ(dz)
+            Faces.ToList.ForEach(Sub(f) f.AddZ(dz))
+            UpdateGeometry(Nothing)
+        End Set
+    End Property
+
     Public Overrides Sub Displace(displacementVector As Line)
         InputPolyline.Displace(displacementVector)
         OffsetPolyline.Displace(displacementVector)

@@ -112,6 +112,20 @@ Public Class ThermalBridge
         End Set
     End Property
 
+    ''' <summary>
+    ''' The absolute height (Z) the bridge runs at, as its lines have it. Setting it moves both
+    ''' lines to that height.
+    ''' </summary>
+    Public Property Invert As Double
+        Get
+            Return Me.FromLine.FromPoint.Z
+        End Get
+        Set(value As Double)
+            Me.FromLine.SetZ(value)
+            Me.ToLine.SetZ(value)
+        End Set
+    End Property
+
     Public Overrides ReadOnly Property Domain As Domains
         Get
             Return Domains.Architectural

@@ -922,5 +922,42 @@ Public Class Sketch
 		Sketcher2D.SetDrawOrder(v, drawOrder)
 	End Sub
 
+	''' <summary>
+	''' Writes the draw order on every figure of the sketch.
+	''' </summary>
+	Public Sub SetDrawOrder(ByVal drawOrder As String)
+		SetDrawOrder(Figures, drawOrder, Sketcher2D.SetDrawOrderMethod.ToAllFigures)
+	End Sub
+
+	''' <summary>
+	''' Transforms every figure of the sketch by the matrix (places an element's sketch drawn at
+	''' the origin).
+	''' </summary>
+	Public Sub TransformBy(ByVal m As Global.VectorDraw.Geometry.Matrix)
+		If m Is Nothing Then Return
+		Figures.ForEach(Sub(f) f.Transformby(m))
+	End Sub
+
+	''' <summary>
+	''' Adds a text with the element's name at the centre of the sketch's figures, for debugging
+	''' drawings.
+	''' </summary>
+	Public Sub AddDebugNames()
+		If Element Is Nothing OrElse Figures.Count = 0 Then Return
+		Dim box As New Global.VectorDraw.Geometry.Box()
+		Figures.ForEach(Sub(f) If f.BoundingBox IsNot Nothing AndAlso Not f.BoundingBox.IsEmpty Then box.AddBox(f.BoundingBox))
+		If box.IsEmpty Then Return
+		Dim doc = Figures(0).Document
+		Dim txt As New Global.VectorDraw.Professional.vdFigures.vdText()
+		If doc IsNot Nothing Then
+			txt.SetUnRegisterDocument(doc)
+			txt.setDocumentDefaults()
+		End If
+		txt.TextString = Element.Name
+		txt.InsertionPoint = New Global.VectorDraw.Geometry.gPoint((box.Min.x + box.Max.x) / 2, (box.Min.y + box.Max.y) / 2, box.Max.z)
+		txt.Height = System.Math.Max(0.05, System.Math.Min(box.Width, box.Height) / 10)
+		Figures.Add(txt)
+	End Sub
+
 End Class
 End Namespace

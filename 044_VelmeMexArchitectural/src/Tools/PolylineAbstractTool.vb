@@ -54,7 +54,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
     Public Sub RaiseUndoableCommand(ByVal c As VelmeMex.Undo.Command)
         RaiseEvent UndoableCommand(c)
     End Sub
-    Protected Sub RaiseUpdateVisualisedToolset(ByVal t As Object, ByVal DeleteExisting As Boolean)
+    Protected Sub RaiseUpdateVisualisedToolset(ByVal t As Object, Optional ByVal DeleteExisting As Boolean = False)
         RaiseEvent UpdateVisualisedToolset(t, DeleteExisting)
     End Sub
 

@@ -321,7 +321,7 @@ Partial Public NotInheritable Class Editor2D
             tool = CreateTool(toolName)
             If tool Is Nothing Then Return Nothing
             _ArchTools.Add(tool)
-            _ExtraTools.UpdateExtraTools(tool.Name, tool.Toolset)
+            _ExtraTools.UpdateExtraTools(tool.Name, tool.Toolset, False)
             AddHandler tool.UndoableCommand, AddressOf HandleToolCommand
             AddHandler tool.UpdateVisualisedToolset, AddressOf UpdateVisualisedToolsetHandler
             AddHandler tool.Deactivate, AddressOf DeactivateToolHandler

@@ -215,7 +215,7 @@ Namespace UI
             _vd.BaseControl.ActiveDocument.GridMeasure.Visible = _Building.ActiveFloor.GridVisible
             _vd.SetCursor(CursorType.CrossArrow)
 
-            AddHandler _vd.BaseControl.ActionDraw, AddressOf amd
+            AddHandler _vd.BaseControl.ActionDraw, AddressOf vdActionDraw
             AddHandler _vd.BaseControl.vdMouseDown, AddressOf vdMouseDown
             AddHandler _vd.BaseControl.vdMouseUp, AddressOf vdMouseUp
             AddHandler _vd.BaseControl.vdMouseLeave, AddressOf vdMouseLeave

@@ -111,7 +111,7 @@ Public NotInheritable Class FloorManager
          ' The strip starts after the space of the two buttons (2 * 20 = 40 px), even though the
          ' buttons are hidden.
          _tabStrip.Left = ButtonWidth * 2
-         _tabStrip.AllowTabClosing = False
+         _tabStrip.AllowTabClosing = Global.Infragistics.Win.DefaultableBoolean.False
          _tabStrip.Name = "tabStripFloors"
          _tabStrip.Size = New System.Drawing.Size(_FloorsPanel.Size.Width - ButtonWidth * 2, _FloorsPanel.Size.Height)
          _tabStrip.Anchor = CType((AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Bottom), AnchorStyles)

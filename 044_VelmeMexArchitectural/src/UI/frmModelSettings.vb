@@ -16,7 +16,7 @@ Public Class frmModelSettings
         AddColorPickerHandlers()
         Dim list = New XControlList(Me, $"Architectural\{Name}", False)
         list.Localize(Application.Current.Language)
-        list.SetDatasource(ModelSettings.Instance, NameOf(ModelSettings.Settings))
+        list.SetDatasource(ModelSettings.Instance, "Settings")
 
         Dim cancellationHandler = New UndoController("Model settings", "Undo model settings")
         AddAppSpecificTabs(tools, cancellationHandler)
@@ -57,11 +57,11 @@ Public Class frmModelSettings
         Dim debugtabtitle = SettingsTabs.TabPages(1)
         SettingsTabs.TabPages.Remove(debugtabtitle)
 
-        For Each tab In tabs
+        For Each settingsTab In tabs
             ' Add(String) creates a new page, which is then the last one; the tab control is
             ' placed on it.
-            SettingsTabs.TabPages.Add(tab.Title)
-            SettingsTabs.TabPages(SettingsTabs.TabPages.Count - 1).Controls.Add(tab)
+            SettingsTabs.TabPages.Add(settingsTab.Title)
+            SettingsTabs.TabPages(SettingsTabs.TabPages.Count - 1).Controls.Add(settingsTab)
         Next
 
         SettingsTabs.TabPages.Add(debugtabtitle)

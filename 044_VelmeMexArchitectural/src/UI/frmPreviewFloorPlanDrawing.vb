@@ -624,8 +624,8 @@ Public Class frmPreviewFloorPlanDrawing
         ' Renaming the radio buttons breaks the lookup.
         Dim key = radio.Name.Replace("Radio", String.Empty) & "_Info"
         LabelInfo.Text = Me(key)
-        _FloorPlan.AssociationType = If(RadioEmbed.Checked, Elements.FloorPlan.FloorPlanAssociationType.EmbeddedFile,
-                                        Elements.FloorPlan.FloorPlanAssociationType.AbsolutePath)
+        _FloorPlan.AssociationType = If(RadioEmbed.Checked, Elements.FloorPlan.FloorPlanAssociationType.Embedded,
+                                        Elements.FloorPlan.FloorPlanAssociationType.Linked)
     End Sub
 
     Private Sub radioColor_CheckedChanged(sender As Object, e As EventArgs)

@@ -189,7 +189,7 @@ Public Class frmPreviewFloorPlanImage
             For Each entity As vdFigure In Document.Model.Entities
                 selection.AddItem(entity)
             Next
-            Return selection.GetBoundingBox
+            Return New Global.VelmeMex.Geometry.Box(selection.GetBoundingBox)
         End Get
     End Property
     Private ReadOnly Property ViewAction() As Boolean

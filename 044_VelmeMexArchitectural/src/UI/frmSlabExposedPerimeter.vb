@@ -44,7 +44,7 @@ Public Class frmSlabExposedPerimeter
         For Each perimeter In otherPerimeters
             vd.ActiveDocument.Model.Entities.Add(perimeter.Item1.ToVdPolyline(vd.ActiveDocument, Color.Gray))
 
-            AddTextToDocument(vd.ActiveDocument, perimeter.Item2, perimeter.Item1.Centroid().TogPoint, 0.5, , Color.Gray)
+            vdUtil.Documents.AddTextToDocument(vd.ActiveDocument, perimeter.Item2, perimeter.Item1.Centroid().TogPoint, 0.5, , Color.Gray)
         Next
     End Sub
 
@@ -54,12 +54,12 @@ Public Class frmSlabExposedPerimeter
         vd.ActiveDocument.Model.Entities.AddItems(exposed.Select(Function(s) s.ToVdline(vd.ActiveDocument, Color.Black, VectorDraw.Professional.Constants.VdConstLineWeight.WD_100mm)).ToArray())
         vd.ActiveDocument.Model.Entities.AddItems(adjacent.Select(Function(s) s.ToVdline(vd.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.WD_000mm)).ToArray())
 
-        AddTextToDocument(vd.ActiveDocument, surface.Label, surface.OuterPolyline.Centroid().TogPoint, 0.5, , Color.Black)
+        vdUtil.Documents.AddTextToDocument(vd.ActiveDocument, surface.Label, surface.OuterPolyline.Centroid().TogPoint, 0.5, , Color.Black)
 
         ' Every exposed and adjacent segment gets its own dimension.
         Dim sketches = (From e In exposed.Concat(adjacent)
                         Select New Elements.Dimension("", surface.Element.Floor, e.FromPoint, e.ToPoint, 1.0, Nothing, "", 2, 0.3, True)
-                        ).Select(Function(d) d.GetSketch(vd.ActiveDocument))
+                        ).Select(Function(d) d.GetSketch(vd.ActiveDocument, False, Global.VelmeMex.Architectural.Sketches.Sketcher2D.SketchType.Normal))
         Dim figures = sketches.SelectMany(Function(s)
                                               Return s.Figures
                                           End Function).ToArray()
@@ -67,18 +67,18 @@ Public Class frmSlabExposedPerimeter
     End Sub
 
     Private Sub AddLegend()
-        Dim bb As New Box(GetBoundingBox(vd.ActiveDocument, False))
+        Dim bb As New Box(vdUtil.Documents.GetBoundingBox(vd.ActiveDocument, False))
         Dim currentpt = bb.BottomLeft.PolarDown(1)
 
         vd.ActiveDocument.Model.Entities.AddItem(New Line(currentpt, currentpt.PolarRight(2)).ToVdline(vd.ActiveDocument, Color.Black, VectorDraw.Professional.Constants.VdConstLineWeight.WD_100mm))
         ' Totals use plan lengths in the current culture's N2 format, e.g. segments of 3.5 and
         ' 4.25 show 7.75; an empty list shows 0.00.
         Dim totalExposed = exposed.Sum(Function(x) x.Length2D).ToString("N2")
-        AddTextToDocument(vd.ActiveDocument, $"Εκτεθειμένη περίμετρος {totalExposed} m", currentpt.PolarRight(3).TogPoint())
+        vdUtil.Documents.AddTextToDocument(vd.ActiveDocument, $"Εκτεθειμένη περίμετρος {totalExposed} m", currentpt.PolarRight(3).TogPoint())
         currentpt = currentpt.PolarDown(1)
         Dim totalAdjacent = adjacent.Sum(Function(x) x.Length2D).ToString("N2")
         vd.ActiveDocument.Model.Entities.AddItem(New Line(currentpt, currentpt.PolarRight(2)).ToVdline(vd.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.WD_000mm))
-        AddTextToDocument(vd.ActiveDocument, $"Περίμετρος σε επαφή με θερμαινόμενο χώρο {totalAdjacent} m", currentpt.PolarRight(3).TogPoint())
+        vdUtil.Documents.AddTextToDocument(vd.ActiveDocument, $"Περίμετρος σε επαφή με θερμαινόμενο χώρο {totalAdjacent} m", currentpt.PolarRight(3).TogPoint())
     End Sub
 
 

@@ -111,8 +111,8 @@ Public Class pnlBuildingModel
         _xPGrid = New XPropertyGrid(Applications.Application.Current.Language, Nothing, True, False)
 
         _xPGrid.Control.Dock = DockStyle.Fill
-        _xPGrid.Control.PinButtonVisible = True
-        _xPGrid.Control.PinButtonChecked = _Building.ViewSettings.PropertyGridVisible
+        DirectCast(_xPGrid.Control, PropertiesGrid).PinButtonVisible = True
+        DirectCast(_xPGrid.Control, PropertiesGrid).PinButtonChecked = _Building.ViewSettings.PropertyGridVisible
         AddHandler _xPGrid.ToolClick, AddressOf XPGrid_ToolClick
         SplitThumb_Property.Panel2.Controls.Add(_xPGrid.Control)
 
@@ -190,7 +190,7 @@ Public Class pnlBuildingModel
     ''' resketched and the 2D document is redrawn. The 3D view is resketched in both cases.
     ''' </summary>
     Private Sub ResketchAll(Optional reCreateSketches As Boolean = False)
-        Dim frm As New WaitForm(_Strings.LocalizedString("Resketching"), _Strings.LocalizedString("Resketching"), WaitForm.WaitImages.progress)
+        Dim frm As New Global.VelmeMex.WindowsForms.WaitForm(_Strings.LocalizedString("Resketching"), _Strings.LocalizedString("Resketching"), Global.VelmeMex.WindowsForms.WaitForm.WaitImages.Wait)
         frm.Show()
         If _Viewer3D IsNot Nothing Then
             _Viewer3D.SketchAll(True)
@@ -366,7 +366,7 @@ Public Class pnlBuildingModel
     Public Sub XPGrid_ToolClick(sender As Object, ToolKey As String)
         Select Case ToolKey.ToLowerInvariant
             Case "pinned"
-                Dim PropertyGridChecked As Boolean = _xPGrid.Control.PinButtonChecked
+                Dim PropertyGridChecked As Boolean = DirectCast(_xPGrid.Control, PropertiesGrid).PinButtonChecked
                 SplitTreeVD_PropertyThumb.Panel2Collapsed = Not PropertyGridChecked
                 _Building.ViewSettings.PropertyGridVisible = PropertyGridChecked
                 RaiseEvent DataChanged(Nothing, Me)

@@ -814,13 +814,15 @@ Public Class CommonSketches
         Return nmesh
     End Function
 
-    Public Shared Function GetPolyfaceFromTorus(d As vdDocument, TorusAngle As Double, TorusFlag As Boolean, MainRad As Double, TorusRad As Double, CurveResolution As Integer, AngleResolution As Integer, MyColor As System.Drawing.Color, Optional Mat As Matrix = Nothing) As vdPolyface
+    Public Shared Function GetPolyfaceFromTorus(d As vdDocument, TorusAngle As Double, TorusFlag As Boolean, MainRad As Double, TorusRad As Double, CurveResolution As Integer, Optional AngleResolution As Integer = 0, Optional MyColor As System.Drawing.Color = Nothing, Optional Mat As Matrix = Nothing) As vdPolyface
         Dim nmesh As New vdPolyface(d)
         ' The cross-section circle lies in the XY plane, MainRad to the left of the Y axis, so
         ' rotating it about Y sweeps the tube around that axis.
         Dim p_NGon As Polyline = Polyline.GetNGon(New Point(-MainRad, 0, 0, -1, -1), CurveResolution, TorusRad)
 
         Dim l As New List(Of VectorDraw.Professional.vdFigures.vdPolyline)
+        ' With no angle resolution given the sweep is divided like the cross-section.
+        If AngleResolution < 1 Then AngleResolution = CurveResolution
         Dim Angle As Double = TorusAngle / AngleResolution
 
         ' The range runs 0 to AngleResolution inclusive, so both ends of the arc get a section.

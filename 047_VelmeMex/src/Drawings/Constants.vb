@@ -193,6 +193,7 @@ Public Class Constants
     TypeUnknown
       ''' <summary>A dashed (discontinuous) line.</summary>
       DiscontinueLine = DASHED
+      SolidLine = SOLID
   End Enum
 
 

@@ -89,6 +89,7 @@ Public Class Document
   ''' Redraws the document's view; with regen its figures are recalculated first.
   ''' </summary>
   Public Sub Redraw(Optional regen As Boolean = True)
+    If DisableRedraw Then Return
     _vdDoc.Redraw(regen)
   End Sub
 
@@ -102,6 +103,61 @@ Public Class Document
     If Not String.IsNullOrWhiteSpace(Layer) Then fig.Layer = GetLayer(Layer)
     If Entities.FindItem(fig) Then Return False
     Return Entities.AddItem(fig)
+  End Function
+
+  ''' <summary>
+  ''' While True, Redraw leaves the view as it is (set while a drawing is rebuilt figure by
+  ''' figure, and cleared at the end).
+  ''' </summary>
+  Public Property DisableRedraw As Boolean
+
+  ''' <summary>
+  ''' The layout whose figures are shown and edited.
+  ''' </summary>
+  Public ReadOnly Property ActiveLayout As vdLayout
+    Get
+      Return _vdDoc.ActiveLayOut
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' Adds the figures to the entities (see AddFigure), each on the layer when one is named.
+  ''' </summary>
+  Public Sub AddFigures(figs As IEnumerable(Of vdFigure), Layer As String)
+    If figs Is Nothing Then Return
+    For Each f In figs.ToList()
+      AddFigure(f, Layer)
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' Adds the group's figures to the entities as one group of the document (see
+  ''' FiguresGroup.AddToDocument).
+  ''' </summary>
+  Public Sub AddGroup(group As FiguresGroup)
+    If group Is Nothing Then Return
+    group.AddToDocument(Me)
+  End Sub
+
+  ''' <summary>
+  ''' The visible figures of the entities within tolerance pixels of the pixel point of the
+  ''' active action's render, the last drawn first. None when no action is running.
+  ''' </summary>
+  Public Function GetEntitiesFromPoint(pixel As System.Drawing.Point, tolerance As Integer) As List(Of vdFigure)
+    Dim result As New List(Of vdFigure)
+    Dim action = _vdDoc.ActiveLayOut?.ActiveAction
+    If action Is Nothing OrElse action.Render Is Nothing Then Return result
+    Dim toPixel As Matrix = action.Render.World2Pixelmatrix
+    For i = Entities.Count - 1 To 0 Step -1
+      Dim f As vdFigure = Entities(i)
+      If Not f.Visible OrElse f.Deleted Then Continue For
+      Dim b As Box = f.BoundingBox
+      If b Is Nothing OrElse b.IsEmpty Then Continue For
+      Dim p1 = toPixel.Transform(b.Min), p2 = toPixel.Transform(b.Max)
+      If pixel.X >= System.Math.Min(p1.x, p2.x) - tolerance AndAlso pixel.X <= System.Math.Max(p1.x, p2.x) + tolerance AndAlso
+         pixel.Y >= System.Math.Min(p1.y, p2.y) - tolerance AndAlso pixel.Y <= System.Math.Max(p1.y, p2.y) + tolerance Then result.Add(f)
+    Next
+    Return result
   End Function
 
   Public Sub RemoveFigures(figs As IEnumerable(Of vdFigure))
@@ -174,6 +230,24 @@ Public Class Document
     Dim block As vdBlock = LoadBlock(FileName, "")
     If block Is Nothing Then Return Nothing
     Return CreateVDInsert(en, block, InsertionPoint, Layer, Rotation, XScale, If(YScale, XScale), If(ZScale, XScale), Attributes)
+  End Function
+
+  ''' <summary>
+  ''' An insert of a loaded block (see LoadBlock) at the point, turned by Rotation (radians) and
+  ''' scaled evenly, on the layer. The insert is returned for the caller's figures and not added
+  ''' to the drawing; the model is the only layout, and no property-changed events are raised
+  ''' here. Nothing when the block is Nothing.
+  ''' </summary>
+  Public Function InsertBlock(Block As vdBlock,
+                              InsertionPoint As gPoint,
+                              Rotation As Double,
+                              Scale As Double,
+                              Layer As String,
+                              Optional layoutName As String = "",
+                              Optional dicAttributes As Dictionary(Of String, String) = Nothing,
+                              Optional throwPropertyChanged As Boolean = True) As vdInsert
+    If Block Is Nothing Then Return Nothing
+    Return CreateVDInsert(False, Block, InsertionPoint, Layer, Rotation, Scale, Scale, Scale, dicAttributes)
   End Function
 
   ''' <summary>
@@ -341,6 +415,46 @@ Public Class Document
     Prepare(rect, vdColor, 0, Layer, LineType)
     rect.LineTypeScale = LineTypeScale
     Return Finish(en, rect)
+  End Function
+
+  ''' <summary>
+  ''' A dx x dy rectangle with one corner on pT1 and the opposite corner at pT1 + (dx, dy); a
+  ''' negative dx or dy runs left or down from pT1.
+  ''' </summary>
+  Public Function CreateRectangle(en As Boolean,
+                                  Layer As String,
+                                  vdColor As Object,
+                                  pT1 As gPoint,
+                                  dx As Double,
+                                  dy As Double) As vdRect
+    Dim p As New gPoint(If(pT1, New gPoint()))
+    Return CreateRectangle(en, Layer, vdColor, System.Math.Abs(dx), System.Math.Abs(dy), New gPoint(p.x + dx / 2, p.y + dy / 2, p.z))
+  End Function
+
+  ''' <summary>
+  ''' A text of one or more lines (split at line breaks) at InsertionPoint, wrapped in a box of
+  ''' BoxWidth, turned by Rotation (radians).
+  ''' </summary>
+  Public Function CreateMultilineText(en As Boolean,
+                                      Text As String,
+                                      InsertionPoint As gPoint,
+                                      Height As Double,
+                                      BoxWidth As Double,
+                                      Rotation As Double,
+                                      Optional vdColor As Object = Nothing,
+                                      Optional HorJustify As VdConstHorJust = VdConstHorJust.VdTextHorLeft,
+                                      Optional VerJustify As VdConstVerJust = VdConstVerJust.VdTextVerBaseLine,
+                                      Optional Layer As String = "") As vdMText
+    Dim txt As New vdMText()
+    txt.TextString = If(Text, "")
+    txt.InsertionPoint = New gPoint(If(InsertionPoint, New gPoint()))
+    txt.Height = Height
+    txt.BoxWidth = BoxWidth
+    txt.HorJustify = HorJustify
+    txt.VerJustify = VerJustify
+    txt.Rotation = Rotation
+    Prepare(txt, vdColor, 0, Layer, Constants.LineTypes.SOLID)
+    Return Finish(en, txt)
   End Function
 
   ''' <summary>

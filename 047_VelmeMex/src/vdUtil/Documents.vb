@@ -51,6 +51,22 @@ Public Class Documents
     End Function
 
     ''' <summary>
+    ''' Adds a text in a colour (the layer's when none is given). A Height of 0 takes the height of
+    ''' the document's standard text style.
+    ''' </summary>
+    Public Shared Function AddTextToDocument(Document As vdDocument,
+                                             sText As String,
+                                             InsertionPoint As gPoint,
+                                             Optional Height As Double = 0,
+                                             Optional PenWidth As Double = 0,
+                                             Optional Color As Color = Nothing) As vdText
+        If Height <= 0 Then Height = Document.TextStyles(0).Height
+        Dim txt = AddTextToDocument(Document, sText, InsertionPoint, Height, PenWidth, PenColors.ByLayer)
+        If Not Color.IsEmpty Then txt.PenColor.SystemColor = Color
+        Return txt
+    End Function
+
+    ''' <summary>
     ''' The text written large across the middle of the drawing, in the colour given, as the
     ''' watermark of prints made without a licence. The caller removes it again.
     ''' </summary>

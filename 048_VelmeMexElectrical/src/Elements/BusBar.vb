@@ -59,7 +59,7 @@ Public Class BusBar
     ' Medium-voltage panels get three fixed library materials and are always three-phase.
     ' Otherwise phases follow the parent bus bar.
     With Electrical.Libraries.SwitchgearMaterials.SharedLib
-      If parentBusBar.Pinakas.NodeVoltageType = Elements.NodeTypeID.MediumVoltage Then
+      If parentBusBar.Pinakas.NodeVoltageType = NodeTypeID.MediumVoltage Then
         Materials.Add(New SwitchgearMaterial(Me, .GetMaterial(New Guid("40CC956F-B333-4E72-81E9-898328AA8428")), settings))
         Materials.Add(New SwitchgearMaterial(Me, .GetMaterial(New Guid("5B38584A-DA38-4305-B4C3-8A127ED53F0E")), settings))
         Materials.Add(New SwitchgearMaterial(Me, .GetMaterial(New Guid("DE09F1D6-6121-46EF-BBBD-0C55228E9B18")), settings))

@@ -747,7 +747,7 @@ Namespace Elements
             End If
             ' Star-delta overrides the harmonic current. Each of the two cables carries the
             ' winding current, 0.58·Ib.
-            If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Libraries.Starters.StarDelta Then
+            If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Starters.StarDelta Then
                 reqIb = Imotor
             End If
             Dim I1 As Double
@@ -833,7 +833,7 @@ Namespace Elements
                         End If
 
                         ' Star-delta compares ampacity with reqIb, that is Imotor, instead of I1.
-                        If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Libraries.Starters.StarDelta Then
+                        If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Starters.StarDelta Then
                             If reqIb <= Iz And du <= DUmax And Imc_start <= Circuit.Load.MotorStartupMaxDUPercent Then
                                 Grouping.libCable = MylibCable
                                 NoOfParallel = No
@@ -881,7 +881,7 @@ Namespace Elements
             If Circuit.Phases = 3 And Grouping.ThirdHarmonicCheckFlag Then
                 reqIb = Ib_
             End If
-            If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Libraries.Starters.StarDelta Then
+            If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Starters.StarDelta Then
                 reqIb = Imotor
             End If
             Dim Iz, reqI1, Imc, R, X, du, Imc_start As Double
@@ -1239,7 +1239,7 @@ Namespace Elements
             Get
                 Dim I As Double = Ib
                 ' Example: a 50 A star-delta motor gives 29 A per winding cable.
-                If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Libraries.Starters.StarDelta Then I = 0.58 * I
+                If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Starters.StarDelta Then I = 0.58 * I
                 Return I
             End Get
         End Property
@@ -1405,7 +1405,7 @@ Namespace Elements
                             ' A single-core second star-delta cable adds 3 more lengths to the
                             ' phase cable. A multi-core one is counted as a separate motor cable.
                             If Circuit.Load.Phases = 3 Then
-                                If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Libraries.Starters.StarDelta Then
+                                If Circuit.Load.LoadType = LoadTypes.Motor AndAlso Circuit.Load.StarterIndex = Starters.StarDelta Then
                                     If Me.Circuit.Cable.Grouping.libCableMotor IsNot Nothing Then
                                         If Me.Circuit.Cable.Grouping.libCableMotor.Poles = 1 Then
                                             LibCable_Length += 3 * Length
@@ -1645,7 +1645,7 @@ Namespace Elements
                 ' TT systems allow 0.2 s for final circuits and 1 s otherwise. Other systems allow
                 ' 0.4 s and 5 s.
                 Select Case ElectricalSettings.EarthingSystemIndex
-                    Case Libraries.EarthingSystem.TT, Libraries.EarthingSystem.TTz
+                    Case EarthingSystem.TT
                         If Circuit.IsFinalCircuit Then Return 0.2 Else Return 1
                     Case Else
                         If Circuit.IsFinalCircuit Then Return 0.4 Else Return 5

@@ -38,6 +38,8 @@ Namespace Elements
         LSZH_Rubber_Compound_M21 = 10
         CPE_Rubber = 11
         PVC_Type_R16 = 12
+        ''' <summary>A bare copper sheath (mineral insulated cable without cover), the same as Copper_Tube.</summary>
+        Uncovered = Copper_Tube
 
     End Enum
 

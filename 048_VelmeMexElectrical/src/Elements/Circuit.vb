@@ -1248,7 +1248,7 @@ Public Class Circuit : Inherits BusbarElement : Implements IHasResources
     ''' </summary>
     Public Overrides ReadOnly Property Standard As ElectricalStandard
         Get
-            Dim es As ElectricalStandard = _ES
+            Dim es As Settings = _ES
             If es IsNot Nothing Then
                 Return es.Standard
             Else

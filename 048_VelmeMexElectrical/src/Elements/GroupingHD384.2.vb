@@ -769,7 +769,7 @@ Namespace Elements
 
         Public Overrides ReadOnly Property TableFactorThita() As String
             Get
-                If Me.GetGroupingType = Electrical.GroupingTypes.Ground Then
+                If Me.GetGroupingType = Elements.GroupingTypes.Ground Then
                     Return "Πίνακας 52-Δ2"
                 Else
                     Return "Πίνακας 52-Δ1"
@@ -795,7 +795,7 @@ Namespace Elements
         Public Overrides ReadOnly Property fG() As Double
             Get
                 'fk
-                If Me.GetGroupingType = Electrical.GroupingTypes.Ground Then
+                If Me.GetGroupingType = Elements.GroupingTypes.Ground Then
                     Return Me.FindfkFromHD384Table52_D3
                 Else
                     Return 1

@@ -1903,13 +1903,13 @@ Partial Public Class GroupingIEC60364
                             Case IEC60364_InstallationMethod.C
                                 ' SheatType.Uncovered selects the bare mineral table. Every other
                                 ' sheath value selects the PVC-covered one.
-                                If CableType.Sheath = SheatType.Uncovered Then
+                                If CableType.Sheath = CableSheath.Uncovered Then
                                     Return GetTable52_7_Mineral_Method_C_BareCable
                                 Else
                                     Return GetTable52_6_Mineral_Method_C_PVCCovered
                                 End If
                             Case Else
-                                If CableType.Sheath = SheatType.Uncovered Then
+                                If CableType.Sheath = CableSheath.Uncovered Then
                                     Return GetTable52_9_Mineral_Methods_E_F_G_BareCable
                                 Else
                                     Return GetTable52_8_Mineral_Methods_E_F_G_PVCCovered

@@ -19,7 +19,7 @@ Namespace Elements
         ''' <summary>The characteristics group (MCB, MCCB, fuse, relay) of the device.</summary>
         ReadOnly Property CharacteristicsGroup As Libraries.CharacteristicsGroup
         ''' <summary>The curve of the given kind, in A and s (or A²s).</summary>
-        ReadOnly Property Polyline(ByVal CurveKind As Libraries.CharacteristicDevice.CurvesTypes) As Geometry.Polyline
+        Default ReadOnly Property Polyline(ByVal CurveKind As Libraries.CharacteristicDevice.CurvesTypes) As Geometry.Polyline
 #Region "Get Functions"
 #Region "fetch time-current characteristics (i.e. tripping times per current values)"
         ReadOnly Property TrippingTime(ByVal Current As Double) As TSystem.Tuple(Of Double, Double)

@@ -310,6 +310,16 @@ Public Class PinakasDimensions
         End Get
     End Property
 
+    ''' <summary>
+    ''' The width one column of the board gives its row of modules on the dimensional drawing:
+    ''' the widest a row of materials may be laid before the next row starts (MWPerRow modules).
+    ''' </summary>
+    Public ReadOnly Property DimColumnWidth As Double
+        Get
+            Return RowWidth
+        End Get
+    End Property
+
 #End Region 'Fields
 
 #Region "Constructors"
@@ -429,7 +439,7 @@ Public Class ProtectiveDeviceSettings
         End Get
     End Property
 
-    Public ReadOnly Property YMin(ByVal CurveKind As Libraries.CharacteristicDevice.CurvesTypes) As Double
+    Default Public ReadOnly Property YMin(ByVal CurveKind As Libraries.CharacteristicDevice.CurvesTypes) As Double
         Get
             Dim Curve As New Libraries.CharacteristicCurve(ProtectiveDevice.CharacteristicsGroup.GetDevice(ProtectiveDevice.ProtectiveDeviceIn).Item(CurveKind))
             Return Curve.YMin

@@ -1183,6 +1183,12 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' per accessory with quantity 1. KNX/EIB output devices are omitted unless CountEIB_KNX is
     ''' set. Without a detail, a line carries "..." and references the material instead.
     ''' </summary>
+    ''' <summary>The quantities of the material, by the name the circuits and busbars use (see GetEstimateOfQuantitiesItem).</summary>
+    Public ReadOnly Property GetEstimateOfQuantities(Optional ByVal CountEIB_KNX As Boolean = False) As List(Of EstimateOfQuantities.Item)
+        Get
+            Return GetEstimateOfQuantitiesItem(CountEIB_KNX)
+        End Get
+    End Property
     Public ReadOnly Property GetEstimateOfQuantitiesItem(Optional ByVal CountEIB_KNX As Boolean = False) As List(Of EstimateOfQuantities.Item)
         Get
             Dim strNominalValue As String = "..."

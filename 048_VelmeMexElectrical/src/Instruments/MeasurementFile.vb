@@ -57,6 +57,13 @@ Namespace Instruments
         ''' UnDefined returns the file's own list, so adding to it changes the file. Any other type
         ''' returns a new filtered list, and changes to it are not kept.
         ''' </summary>
+        ''' <summary>The groups of one type (all groups for UnDefined), as MeasurementGroups gives them.</summary>
+        Default Public ReadOnly Property Groups(GroupType As Electrical.Elements.Measurement.Types) As IList(Of MeasurementGroup)
+            Get
+                Return MeasurementGroups(GroupType)
+            End Get
+        End Property
+
         Public ReadOnly Property MeasurementGroups(Optional GroupTypeFilter As Electrical.Elements.Measurement.Types = Electrical.Elements.Measurement.Types.UnDefined) As IList(Of MeasurementGroup)
             Get
                 If GroupTypeFilter = Electrical.Elements.Measurement.Types.UnDefined Then Return _MeasurementGroups

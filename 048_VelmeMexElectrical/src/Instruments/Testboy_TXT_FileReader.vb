@@ -62,7 +62,7 @@ Namespace Instruments
                 If result IsNot Nothing Then
                     ' Every group goes into the NothingB list whatever its GroupType, so consumers
                     ' must use GroupType to tell the tests apart.
-                    mfile.Measurements(Elements.Measurement.Types.NothingB).Add(result)
+                    mfile.MeasurementGroups(Elements.Measurement.Types.UnDefined).Add(result)
                 End If
             Next
 
@@ -241,7 +241,7 @@ Namespace Instruments
         End Sub
 
         Private Sub SanitizeSymbols(mfile As MeasurementFile)
-            For Each m In mfile.Measurements(Elements.Measurement.Types.NothingB)
+            For Each m In mfile.MeasurementGroups(Elements.Measurement.Types.UnDefined)
                 For Each m1 In m.Measurements
                     Select Case m1.Symbol
                         Case "Um"

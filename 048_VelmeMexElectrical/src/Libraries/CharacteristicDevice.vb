@@ -189,6 +189,12 @@ Namespace Libraries
                 End Select
             End Get
         End Property
+        ''' <summary>The curve of the kind, as the default property Curve gives it.</summary>
+        Public ReadOnly Property Item(Kind As CurvesTypes) As CharacteristicCurve
+            Get
+                Return Curve(Kind)
+            End Get
+        End Property
         Public Property Settings As ProtectiveDeviceSettings Implements IProtectiveDeviceCurves.Settings
             Get
                 Return _Settings

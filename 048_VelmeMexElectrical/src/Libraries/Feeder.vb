@@ -393,6 +393,22 @@ Namespace Libraries
         End Property
 
         ''' <summary>
+        ''' True when the other feeder is made of the same materials in the same order, whatever
+        ''' its code and name: a duplicate within a category.
+        ''' </summary>
+        ''' <summary>True when the other feeder has the same materials: F(other) reads as IsSame(other).</summary>
+        Default Public ReadOnly Property SameAs(other As Feeder) As Boolean
+            Get
+                Return IsSame(other)
+            End Get
+        End Property
+
+        Public Function IsSame(other As Feeder) As Boolean
+            If other Is Nothing Then Return False
+            Return MaterialGUIDs.Select(Function(g) g.ToLowerInvariant).SequenceEqual(other.MaterialGUIDs.Select(Function(g) g.ToLowerInvariant))
+        End Function
+
+        ''' <summary>
         ''' Appends a library material to the feeder by its GUID; a material without library entry
         ''' (Nothing) is skipped.
         ''' </summary>

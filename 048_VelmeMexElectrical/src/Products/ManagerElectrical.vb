@@ -31,17 +31,17 @@ Namespace Products
         ''' <summary>
         ''' Returns a new list on each call, so callers can change it without affecting the manager.
         ''' </summary>
-        Public Overrides ReadOnly Property ProductCategories As List(Of Categories)
+        Public Overrides ReadOnly Property ProductCategories As List(Of VelmeMex.Products.Categories)
             Get
-                Return New List(Of Categories) From {
-                    Categories.FD_Transformers,
-                    Categories.GEN_DieselGenerators,
-                    Categories.FD_UninterruptedPowerSystems,
-                    Categories.ROT_ElectricMotors,
-                    Categories.RE_PVModules,
-                    Categories.RE_PVInverters,
-                    Categories.BAT_Battery,
-                    Categories.ILU_Luminaires}
+                Return New List(Of VelmeMex.Products.Categories) From {
+                    VelmeMex.Products.Categories.FD_Transformers,
+                    VelmeMex.Products.Categories.GEN_DieselGenerators,
+                    VelmeMex.Products.Categories.FD_UninterruptedPowerSystems,
+                    VelmeMex.Products.Categories.ROT_ElectricMotors,
+                    VelmeMex.Products.Categories.RE_PVModules,
+                    VelmeMex.Products.Categories.RE_PVInverters,
+                    VelmeMex.Products.Categories.BAT_Battery,
+                    VelmeMex.Products.Categories.ILU_Luminaires}
             End Get
         End Property
 
@@ -51,26 +51,26 @@ Namespace Products
 
 #Region "Table methods"
 
-        Public Overrides Function GetModelTableCategory(table As ModelTable) As Categories
+        Public Overrides Function GetModelTableCategory(table As ModelTable) As VelmeMex.Products.Categories
             ' Select Case True runs the TypeOf tests in order and the first match wins. A table
             ' type that derives from another listed type must come before it.
             Select Case True
                 Case TypeOf table Is Products.BatteryTable
-                    Return Categories.BAT_Battery
+                    Return VelmeMex.Products.Categories.BAT_Battery
                 Case TypeOf table Is Products.DieselGeneratorTable
-                    Return Categories.GEN_DieselGenerators
+                    Return VelmeMex.Products.Categories.GEN_DieselGenerators
                 Case TypeOf table Is Products.ElectricMotorTable
-                    Return Categories.ROT_ElectricMotors
+                    Return VelmeMex.Products.Categories.ROT_ElectricMotors
                 Case TypeOf table Is Products.LuminaireTable
-                    Return Categories.ILU_Luminaires
+                    Return VelmeMex.Products.Categories.ILU_Luminaires
                 Case TypeOf table Is Products.PVModuleTable
-                    Return Categories.RE_PVModules
+                    Return VelmeMex.Products.Categories.RE_PVModules
                 Case TypeOf table Is Products.PVInverterTable
-                    Return Categories.RE_PVInverters
+                    Return VelmeMex.Products.Categories.RE_PVInverters
                 Case TypeOf table Is Products.TransformerTable
-                    Return Categories.FD_Transformers
+                    Return VelmeMex.Products.Categories.FD_Transformers
                 Case TypeOf table Is Products.UPSTable
-                    Return Categories.FD_UninterruptedPowerSystems
+                    Return VelmeMex.Products.Categories.FD_UninterruptedPowerSystems
                 Case Else
                     ' Returns 0 for any table type not listed above.
                     Return 0
@@ -138,44 +138,44 @@ Namespace Products
         ''' Each new table starts with one default model of the matching type. An unlisted category
         ''' gives Nothing.
         ''' </summary>
-        Public Overrides Function GetNewTable(Category As Categories) As ModelTable
+        Public Overrides Function GetNewTable(Category As VelmeMex.Products.Categories) As ModelTable
             Select Case Category
-                Case Categories.BAT_Battery
+                Case VelmeMex.Products.Categories.BAT_Battery
                     Dim tbl = New BatteryTable()
                     tbl.Models.Add(New BatteryModel())
                     Return tbl
 
-                Case Categories.GEN_DieselGenerators
+                Case VelmeMex.Products.Categories.GEN_DieselGenerators
                     Dim tbl = New DieselGeneratorTable()
                     tbl.Models.Add(New DieselGeneratorModel())
                     Return tbl
 
-                Case Categories.ROT_ElectricMotors
+                Case VelmeMex.Products.Categories.ROT_ElectricMotors
                     Dim tbl = New ElectricMotorTable()
                     tbl.Models.Add(New ElectricMotorModel())
                     Return tbl
 
-                Case Categories.ILU_Luminaires
+                Case VelmeMex.Products.Categories.ILU_Luminaires
                     Dim tbl = New LuminaireTable()
                     tbl.Models.Add(New LuminaireModel())
                     Return tbl
 
-                Case Categories.RE_PVModules
+                Case VelmeMex.Products.Categories.RE_PVModules
                     Dim tbl = New PVModuleTable()
                     tbl.Models.Add(New PVModuleModel())
                     Return tbl
 
-                Case Categories.RE_PVInverters
+                Case VelmeMex.Products.Categories.RE_PVInverters
                     Dim tbl = New PVInverterTable()
                     tbl.Models.Add(New PVInverterModel())
                     Return tbl
 
-                Case Categories.FD_Transformers
+                Case VelmeMex.Products.Categories.FD_Transformers
                     Dim tbl = New TransformerTable()
                     tbl.Models.Add(New TransformerModel())
                     Return tbl
 
-                Case Categories.FD_UninterruptedPowerSystems
+                Case VelmeMex.Products.Categories.FD_UninterruptedPowerSystems
                     Dim tbl = New UPSTable()
                     tbl.Models.Add(New UPSModel())
                     Return tbl
@@ -193,7 +193,7 @@ Namespace Products
 
 #Region "Versioning"
 
-        Public Overrides Function GetProductsUpdater(cat As Categories) As ProductsUpdater
+        Public Overrides Function GetProductsUpdater(cat As VelmeMex.Products.Categories) As ProductsUpdater
             ' No category has an updater, so this always returns Nothing.
             Return Nothing
         End Function
@@ -208,7 +208,7 @@ Namespace Products
         Public Function FindMotor(phases As Integer, rvoltage As Integer,
                                      Optional tables As IEnumerable(Of ModelTable) = Nothing) As ElectricMotorTable
             ' When tables is Nothing, the search runs over the cached motor library.
-            If tables Is Nothing Then tables = GetCachedLibrary(Categories.ROT_ElectricMotors).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.ROT_ElectricMotors).Tables
 
             Dim tbl As ElectricMotorTable = Nothing
             ' The typed loop variable casts each element, so a table of another type throws
@@ -229,7 +229,7 @@ Namespace Products
         Public Function FindDieselGenerator(phases As Integer,
                                      Optional tables As IEnumerable(Of ModelTable) = Nothing) As DieselGeneratorTable
 
-            If tables Is Nothing Then tables = GetCachedLibrary(Categories.GEN_DieselGenerators).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.GEN_DieselGenerators).Tables
 
             Dim tbl As DieselGeneratorTable = Nothing
             ' Matches on phases only and returns the first such table, or Nothing.
@@ -250,7 +250,7 @@ Namespace Products
                                 phases As Integer,
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -267,7 +267,7 @@ Namespace Products
         Public Function GetLowVoltageTransformers(
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -283,7 +283,7 @@ Namespace Products
         Public Function GetMediumVolatgeTransformers(
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -302,7 +302,7 @@ Namespace Products
                                 transformerType As TransformerTable.InsulationTypes,
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -319,7 +319,7 @@ Namespace Products
                                     phases As Integer,
                                     Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of UPSTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(Categories.FD_UninterruptedPowerSystems).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_UninterruptedPowerSystems).Tables
 
             Dim tbl As New ExtendedList(Of UPSTable)
             For Each m As UPSTable In tables

@@ -32,7 +32,7 @@ Public Class LineDetailedCalculationIEC60364 : Inherits Documents.Section : Impl
         _listPinakes.AddRange(listPinakes)
         Title = _Strings.LocalizedString("TitleIEC60364")
         ' Under the ELOT standard the title names the Greek standard instead.
-        If project.ElectricalSettings.Standard = Electrical.Elements.ElectricalStandard.ELOT60364 Then Title = Title.Replace("IEC", "ΕΛΟΤ")
+        If project.ElectricalSettings.Standard = ElectricalStandard.ELOT60364 Then Title = Title.Replace("IEC", "ΕΛΟΤ")
         MarginTop = 1.5
         MarginBottom = 1.4
         InitializeHeaderFooter()
@@ -50,7 +50,7 @@ Public Class LineDetailedCalculationIEC60364 : Inherits Documents.Section : Impl
         _listCircuits.AddRange(listCircuits)
         Title = _Strings.LocalizedString("TitleIEC60364")
         ' Only the full standard name is replaced here, so another "IEC" in the title stays as is.
-        If project.ElectricalSettings.Standard = Electrical.Elements.ElectricalStandard.ELOT60364 Then Title = Title.Replace("IEC 60364", "ΕΛΟΤ 60364")
+        If project.ElectricalSettings.Standard = ElectricalStandard.ELOT60364 Then Title = Title.Replace("IEC 60364", "ΕΛΟΤ 60364")
         MarginTop = 1.5
         MarginBottom = 1.4
 

@@ -80,7 +80,7 @@ Namespace Reports
 			Dim BodyTable As VelmeMex.Documents.Table = New VelmeMex.Documents.Table(PageNetWidth, {3, 15, 30, 7, 20, 25}) With
 				{.Cell_ActiveStyle = _doc.GetStyle("ExtraSmall"),
 				.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center,
-				.Cell_ActiveBackColor = Document.ReportTableHeaderColor}
+				.Cell_ActiveBackColor = VelmeMex.Documents.Document.ReportTableHeaderColor}
 			With BodyTable
 				' The column widths give six columns. This cell spans the first four (No to
 				' Length) and the next spans the two connection points, so spans must add up to

@@ -46,7 +46,7 @@ Namespace Reports
             Title = _strings.LocalizedString("TitleIEC60364")
             ' The replacement needs the localized title to contain the exact text "IEC 60364";
             ' otherwise the title stays as it is.
-            If project.ElectricalSettings.Standard = Elements.ElectricalStandard.ELOT60364 Then Title = Title.Replace("IEC 60364", "ΕΛΟΤ 60364")
+            If project.ElectricalSettings.Standard = ElectricalStandard.ELOT60364 Then Title = Title.Replace("IEC 60364", "ΕΛΟΤ 60364")
 
         End Sub
 

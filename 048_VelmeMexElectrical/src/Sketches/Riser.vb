@@ -134,7 +134,7 @@ Namespace Sketches
 
 					Dim t = dictData(s).TopLeft
 					Dim tW = dictData(s).Width
-					Debug.Print($"    Line 155 Node Added : {s.ShortName},  Topleft=({t.X:N0}, {t.Y:N0}), W={tW}")
+					System.Diagnostics.Debug.Print($"    Line 155 Node Added : {s.ShortName},  Topleft=({t.X:N0}, {t.Y:N0}), W={tW}")
 				Next
 
 				' Stored widths are always BoxWidth, so siblings advance by a fixed step.
@@ -144,7 +144,7 @@ Namespace Sketches
 
 			Dim n_Width As Double = _EDS.BoxWidth
 			dictSubNodesData.Add(n, New BlockDiagramItemData(n, TopLeft, n_Width, _EDS.BoxHeight))
-			Debug.Print($"line 164 Node added : {n.ShortName},  Topleft=({TopLeft.X:N0}, {TopLeft.Y:N0}), W={n_Width}")
+			System.Diagnostics.Debug.Print($"line 164 Node added : {n.ShortName},  Topleft=({TopLeft.X:N0}, {TopLeft.Y:N0}), W={n_Width}")
 			Return dictSubNodesData
 		End Function
 

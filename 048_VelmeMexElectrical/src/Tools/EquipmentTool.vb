@@ -178,14 +178,14 @@ Friend Class EquipmentTool
         If Selection.Count = 1 Then
 
             If TypeOf Selection(0) Is Battery_Symbol Then
-                imageName = Manager.Instance.ImageName(Categories.Battery)
+                imageName = Manager.Instance.ImageName(VelmeMex.Products.Categories.Battery)
                 Props.AddRange({"Name", "Room", "Battery", "ManufacturerName", "ModelSeries", "ModelFamily", "ModelName", "ModelDimensions",
                                "Weight", "Capacity", "NumberOfModules", "RatedVoltage", "VoltageRange",
                                "Point", "Elevation", "Angle",
                                "Color", "Transparency", "LegendVisible", "LegendAngle", "LegendPoint", "LegendTextHeight"})
 
             ElseIf TypeOf Selection(0) Is Inverter_Symbol Then
-                imageName = Manager.Instance.ImageName(Categories.Inverter)
+                imageName = Manager.Instance.ImageName(VelmeMex.Products.Categories.Inverter)
                 Props.AddRange({"Name", "Room", "Inverter", "ManufacturerName", "ModelSeries", "ModelFamily", "ModelName", "ModelDimensions", "Weight", "P_dcr",
                                 "NumberOfMPPTs", "InputsPerMPPT",
                                 "V_dcr", "MPPT_DCVoltageRange", "V_start", "P_MPPT_max", "I_MPPT_max", "I_MPPT_scmax", "P_acr", "Smax", "I_AC_max", "V_acr", "Efficiency",
@@ -554,7 +554,7 @@ Friend Class EquipmentTool
 
         End If
 
-        If e.Button = MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
 
         End If
     End Sub
@@ -571,7 +571,7 @@ Friend Class EquipmentTool
 
         End If
 
-        If e.Button = MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
             _ContextMenuIsVisible = True
             ' The menu opens at the screen cursor position. ContextMenu_Opening then picks which
             ' items to show.

@@ -13,6 +13,9 @@ Namespace UI
     ''' </summary>
     Partial Class frmTrippingCurve
 
+        ''' <summary>Holds the form's components (the chart timer).</summary>
+        Private components As System.ComponentModel.IContainer
+
         ''' <summary>The tab the form opens on, in the order of the tabs.</summary>
         Public Enum Modes
             ProtectionAgainstOverload = 0

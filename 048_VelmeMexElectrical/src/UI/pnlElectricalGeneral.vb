@@ -430,13 +430,13 @@ Public Partial Class pnlElectricalGeneral
         lImageList.Images.Add("VoltageDrop", VelmeMex.Imaging.Utils.GetImage("Common\cable_voltage.png"))
 
         Manager.Instance.ProductCategories.ForEach(Sub(c)
-                                                       lImageList.Images.Add(c.ToString, Utils.GetImage(Manager.Instance.ImageName(c)))
+                                                       lImageList.Images.Add(c.ToString, VelmeMex.Imaging.Utils.GetImage(Manager.Instance.ImageName(c)))
                                                        ' Each category gets two images: the plain one under
                                                        ' its own name, and a copy with a check overlay
                                                        ' under "Def" plus the name. For example,
                                                        ' Transformers also gets DefTransformers.
                                                        ' SetNodeAppearanceAsDefault relies on this pairing.
-                                                       lImageList.Images.Add($"Def{c.ToString}", Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", Utils.OverlayPosition.BottomRight))
+                                                       lImageList.Images.Add($"Def{c.ToString}", Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.BottomRight))
                                                    End Sub)
         Return lImageList
     End Function

@@ -102,7 +102,7 @@ Public Class pnlElectricalLoadKinds
             vlist.ValueListItems.Add(New Infragistics.Win.ValueListItem(LoadCriticality.LoadCriticalities.Critical_Loads, _xControls.GetString("CriticalLoads")))
 
             B.Columns("CriticalityName").ValueList = vlist
-            B.Columns("CriticalityName").Style = ColumnStyle.DropDownList
+            B.Columns("CriticalityName").Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList
         End If
 
         B.Columns("Name").Width = 300

@@ -289,7 +289,7 @@ Partial Class pnlIncomer
                 ' still returned.
                 If Me._pnlDistribution.ActiveMaterial Is Nothing Then Exit Select
                 If Me.ActiveIncomerCircuit Is Nothing Then Exit Select
-                Debug.Assert(Not Me.ActiveIncomerCircuit.OvercurrentMaterial Is Nothing)
+                System.Diagnostics.Debug.Assert(Not Me.ActiveIncomerCircuit.OvercurrentMaterial Is Nothing)
                 ' The tripping curve opens in overload mode with the incomer cable's Ia.
                 With New frmTrippingCurve(Me.ActiveIncomerCircuit, Me._pnlDistribution.ActiveMaterial, Me._ES, Me.ActiveIncomerCircuit.Cable.Ia, frmTrippingCurve.Modes.ProtectionAgainstOverload)
                     If .ShowDialog = Windows.Forms.DialogResult.OK Then

@@ -283,7 +283,7 @@ Public Class pnlPinakasBOQ
                 layout.Bands(0).Columns("ManufacturerProductNo").Header.Caption = _Controls.GetString("ManufacturerProductNo")
                 ' The header image file is named after the manufacturer value, e.g. ABB gives
                 ' "SwitchgearMaterials\ABB.png".
-                layout.Bands(0).Columns("ManufacturerProductNo").Header.Appearance.Image = Imaging.GetImage("SwitchgearMaterials\" + _ES.MaterialsManufacturer.ToString & ".png")
+                layout.Bands(0).Columns("ManufacturerProductNo").Header.Appearance.Image = Imaging.Utils.GetImage("SwitchgearMaterials\" + _ES.MaterialsManufacturer.ToString & ".png")
                 layout.Bands(0).Columns("ManufacturerProductNo").Header.Appearance.ImageHAlign = HAlign.Center
                 layout.Bands(0).Columns("ManufacturerProductNo").Header.Appearance.ImageVAlign = VAlign.Bottom
 
@@ -459,33 +459,33 @@ Public Class pnlPinakasBOQ
             Case TypeOf itm.RelativeMaterial Is VelmeMex.Electrical.Libraries.MaterialDetails
                 Dim mtr As VelmeMex.Electrical.Libraries.MaterialDetails = itm.RelativeMaterial
                 If mtr.Material.ManufacturerImageFileName(_ES.MaterialsManufacturer) <> "" Then
-                    e.Row.Cells("Unbound_Image").Value = Imaging.GetImage($"SwitchgearMaterials\{mtr.Material.ManufacturerImageFileName(_ES.MaterialsManufacturer)}")
+                    e.Row.Cells("Unbound_Image").Value = Imaging.Utils.GetImage($"SwitchgearMaterials\{mtr.Material.ManufacturerImageFileName(_ES.MaterialsManufacturer)}")
                 End If
 
                 Select Case _ES.MaterialsManufacturer
                     Case VelmeMex.Electrical.Libraries.Material.Manufacturers.ABB
                         ' The five manufacturer cases are only reached for a named manufacturer,
                         ' which is when Columns includes ManufacturerProductNo.
-                        If mtr.ABBProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.GetImage("common\PDF.png")
+                        If mtr.ABBProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.Utils.GetImage("common\PDF.png")
                     Case VelmeMex.Electrical.Libraries.Material.Manufacturers.HAGER
-                        If mtr.HAGERProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.GetImage("common\PDF.png")
+                        If mtr.HAGERProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.Utils.GetImage("common\PDF.png")
                     Case VelmeMex.Electrical.Libraries.Material.Manufacturers.Legrand
-                        If mtr.LegrandProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.GetImage("common\PDF.png")
+                        If mtr.LegrandProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.Utils.GetImage("common\PDF.png")
                     Case VelmeMex.Electrical.Libraries.Material.Manufacturers.Schneider
-                        If mtr.SchneiderProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.GetImage("common\PDF.png")
+                        If mtr.SchneiderProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.Utils.GetImage("common\PDF.png")
                     Case VelmeMex.Electrical.Libraries.Material.Manufacturers.SIEMENS
-                        If mtr.SIEMENSProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.GetImage("common\PDF.png")
+                        If mtr.SIEMENSProductDataSheet <> "" Then e.Row.Cells("ManufacturerProductNo").ButtonAppearance.Image = Imaging.Utils.GetImage("common\PDF.png")
                 End Select
 
             Case TypeOf itm.RelativeMaterial Is VelmeMex.Electrical.Libraries.Material
                 Dim mtr As VelmeMex.Electrical.Libraries.Material = itm.RelativeMaterial
                 If mtr.ManufacturerImageFileName(_ES.MaterialsManufacturer) <> "" Then
-                    e.Row.Cells("Unbound_Image").Value = Imaging.GetImage($"SwitchgearMaterials\{mtr.ManufacturerImageFileName(_ES.MaterialsManufacturer)}")
+                    e.Row.Cells("Unbound_Image").Value = Imaging.Utils.GetImage($"SwitchgearMaterials\{mtr.ManufacturerImageFileName(_ES.MaterialsManufacturer)}")
                 End If
 
 
             Case TypeOf itm.RelativeMaterial Is VelmeMex.Electrical.Libraries.Cable
-                e.Row.Cells("Unbound_Image").Value = Imaging.GetImage($"Electrical\{DirectCast(itm.RelativeMaterial, Libraries.Cable).Type.Image}")
+                e.Row.Cells("Unbound_Image").Value = Imaging.Utils.GetImage($"Electrical\{DirectCast(itm.RelativeMaterial, Libraries.Cable).Type.Image}")
         End Select
 
 

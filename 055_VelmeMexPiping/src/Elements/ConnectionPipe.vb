@@ -15,7 +15,7 @@ Namespace Elements
     ''' </summary>
     <DebuggerDisplay("{Name} {FromName} - {ToName} {PipeFluid}")>
     Public MustInherit Class ConnectionPipe
-        Inherits VelmeMex.Architectural.Elements.Element
+        Inherits VelmeMex.Architectural.Elements.LinearElement
         Implements VelmeMex.Products.IHasProductReferences
         Implements VelmeMex.DataTypes.IHasResources
         Implements VelmeMex.DataTypes.INeedsInitialization
@@ -300,7 +300,7 @@ Namespace Elements
             End Get
         End Property
 
-        Public Property ModelURL As String Implements VelmeMex.WindowsForms.IHasCategoryHelp.ModelURL
+        Public Property ModelURL As String
             Get
                 Return If(PipeRoute.Model?.ModelURL, "")
             End Get
@@ -309,7 +309,7 @@ Namespace Elements
             End Set
         End Property
 
-        Public Property ModelGSearch As String Implements VelmeMex.WindowsForms.IHasCategoryHelp.ModelGSearch
+        Public Property ModelGSearch As String
             Get
                 Return If(PipeRoute.Model?.ModelGSearch, "")
             End Get
@@ -1026,8 +1026,8 @@ Namespace Elements
         Public ReadOnly Property d1U As Double
             Get
                 Dim d1Meters = d1 / 1000
-                If Floor.Building.LengthUnit = Units.Unit.mm Then
-                    d1Meters = Units.UnitConverter.Convert(d1, Units.Unit.m, Units.Unit.mm)
+                If Floor.Building.LengthUnit = Units.Length.mm Then
+                    d1Meters = Units.UnitConverter.Convert(d1, Units.Length.meter, Units.Length.mm)
                 End If
                 Return d1Meters
             End Get
@@ -1398,7 +1398,7 @@ Namespace Elements
         Public Overridable Function CanMoveGrip(p As Geometry.Point) As Boolean
             Dim lp2D = GetFinalPolyline2D(False)
 
-            If PipeFluid = Piping.PipeRunningFluid.HeatingWaterMix Then
+            If PipeFluid = Piping.Elements.PipeRunningFluid.HeatingWaterMix Then
                 If Material = PipeMaterials.Flexible Then
                     Return True
                 Else
@@ -1450,7 +1450,7 @@ Namespace Elements
                     End If
                     ' Flexible mix pipes get a midpoint grip per segment. Rigid mix pipes get a
                     ' grip at an end attached to a non-fitting element.
-                    If PipeFluid = Piping.PipeRunningFluid.HeatingWaterMix Then
+                    If PipeFluid = Piping.Elements.PipeRunningFluid.HeatingWaterMix Then
                         If Material = PipeMaterials.Flexible Then
                             Dim pt As New Architectural.Elements.aPoint(seg.MidPoint, Me, Architectural.Elements.aPoint.PointType.CenterOfFlexiblePipe)
                             pt.ExtraProperties = seg
@@ -1976,7 +1976,7 @@ Namespace Elements
             Dim t = New TSystem.Text.Table(Of ConnectionPipe)(pipes, properties.ToArray).WithNewColumnHeader(NameOf(FromElement), "From").WithNewColumnHeader(NameOf(ToElement), "To")
             ' The Vertexes column is filled from the polyline text rather than a property.
             t.Columns.Single(Function(c) c.Header = "Vertexes").ValueGetter = Function(p As ConnectionPipe) p.Polyline.DebugStringN3
-            Return t.Stringify(Nothing)
+            Return t.Stringify()
         End Function
 
         ''' <summary>

@@ -381,7 +381,7 @@ Namespace Elements
         ''' The list is built once on first access and shared by every point. Changing its contents
         ''' changes CanConnectTo everywhere.
         ''' </summary>
-        Public Shared ReadOnly Property AllowedConnections As List(Of Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
+        Public Shared ReadOnly Property AllowedConnections As List(Of System.Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
             Get
                 If _allowedConnections Is Nothing Then
                     _allowedConnections = GetAllowedConnections()
@@ -389,10 +389,10 @@ Namespace Elements
                 Return _allowedConnections
             End Get
         End Property
-        Private Shared _allowedConnections As List(Of Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
+        Private Shared _allowedConnections As List(Of System.Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
 
-        Private Shared Function GetAllowedConnections() As List(Of Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
-            Dim result = New List(Of Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
+        Private Shared Function GetAllowedConnections() As List(Of System.Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
+            Dim result = New List(Of System.Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes))
 
             ' Pairs are unordered, so adding (A, B) after (B, A) also throws. The throw escapes
             ' from the AllowedConnections getter and leaves the cache at Nothing, so every later
@@ -503,7 +503,7 @@ Namespace Elements
             Return result
         End Function
 
-        Private Shared Function ListContains(list As List(Of Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes)),
+        Private Shared Function ListContains(list As List(Of System.Tuple(Of ConnectionPort.ConnectionTypes, ConnectionPort.ConnectionTypes)),
                                              a As ConnectionPort.ConnectionTypes,
                                              b As ConnectionPort.ConnectionTypes) As Boolean
             ' AndAlso binds tighter than OrElse, so this matches (a, b) in either order.

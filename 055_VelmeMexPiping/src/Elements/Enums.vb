@@ -10,5 +10,7 @@ Public Enum ManifoldNoOfHeaders
    Both = 1
    OneForColdWater
    OneForHotWater
+   ''' <summary>Two headers: one for cold and one for hot water.</summary>
+   two = Both
 End Enum
 End Namespace

@@ -18,6 +18,7 @@ Imports VectorDraw.Professional.vdFigures
 Imports VelmeMex.Piping.Products.ElementAccessories
 Imports VelmeMex.Drawings.SymbolDesign
 Imports Box = VelmeMex.Geometry.Box
+Imports Util = VelmeMex.Architectural.Sketches.Util
 
 Namespace Elements
     Public Class Manifold

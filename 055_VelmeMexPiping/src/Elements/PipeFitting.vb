@@ -20,6 +20,7 @@ Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
 Imports Box = VelmeMex.Geometry.Box
+Imports Rectangle = VelmeMex.Geometry.Rectangle
 
 Namespace Elements
 
@@ -40,7 +41,7 @@ Namespace Elements
                 Return False
             End Get
             Set(value As Boolean)
-                Me._Visible2D.Value = value
+                Me._Visible2D = value
             End Set
         End Property
 
@@ -55,7 +56,7 @@ Namespace Elements
                 Return False
             End Get
             Set(value As Boolean)
-                Me._Visible3D.Value = value
+                Me._Visible3D = value
             End Set
         End Property
 
@@ -305,7 +306,7 @@ Namespace Elements
         Private Function GetCompatibleFamilies(pSystem As PipingSystem, fitTypes As IEnumerable(Of PipingSystem.FittingTypes)) As ExtendedList(Of PipeAccessoryTable)
             Dim alternativeFittingFamilies As New ExtendedList(Of PipeAccessoryTable)
             Dim fittingFamily As PipeAccessoryTable
-            Dim [lib] As PipeAccessoriesLibrary = Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, Libraries.LibraryType.DefaultCatalogue, Me.Project.Units)
+            Dim [lib] As PipeAccessoriesLibrary = Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.DefaultCatalogue, Me.Project.Units)
             For Each ft As PipingSystem.FittingTypes In fitTypes
                 fittingFamily = pSystem.FittingFamily(ft)
                 If fittingFamily Is Nothing Then
@@ -496,7 +497,7 @@ Namespace Elements
             If pipes.Count = 0 Then Return
             Dim accModel As PipeAccessoryModel = Me.AccessoryModel
             If accModel Is Nothing Then Return
-            Dim accLib As PipeAccessoriesLibrary = Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, Libraries.LibraryType.DefaultCatalogue, Me.Project.Units)
+            Dim accLib As PipeAccessoriesLibrary = Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.DefaultCatalogue, Me.Project.Units)
             For i As Integer = 0 To pipes.Count - 1
                 Dim currentPipeModel As PipeModel = pipes(i).PipeRoute.Model
                 Dim newModelDN As Integer = currentPipeModel.Port1.DN_Enum
@@ -1500,7 +1501,7 @@ finished:
 
             Dim t As New Table(Of PipeFitting)(fittings, columns.ToArray)
 
-            s = t.Stringify(Nothing)
+            s = t.Stringify()
             Return s
         End Function
 

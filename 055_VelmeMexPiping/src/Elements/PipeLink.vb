@@ -295,7 +295,7 @@ Namespace Elements
       Dim connectionPoint As Point = Nothing
       Dim minDist As Double
 
-      For Each pipe In IPipeConnectable.GetConnectedPipes(Nothing)
+      For Each pipe As ConnectionPipe In IPipeConnectable.GetConnectedPipes(Nothing)
         Dim polyline = pipe.GetFinalPolyline3D(True, False)
 
         Dim pipeConnectionPoint As Point
@@ -391,7 +391,7 @@ Namespace Elements
         Dim pipeDistList = New List(Of PipeDist)
         Dim connectionPoint = PortOnElement.Point
 
-        For Each pipe In connectedPipes
+        For Each pipe As ConnectionPipe In connectedPipes
           Dim pipeDist As PipeDist
           pipeDist.Pipe = pipe
           ' Distance is measured from the pipe vertex on this element's side to the bare port, not
@@ -512,7 +512,7 @@ Namespace Elements
       Dim pSistem As PipingSystem = _pipe.PipeRoute.PipingSystem
       ' Falls back to the project's pipe settings for this model when the route has no piping
       ' system of its own. If neither has one, no reducer is added.
-      If pSistem Is Nothing Then pSistem = _pipe.Project.PipeSettings.Sistem(_pipe.PipeRoute.Model)
+      If pSistem Is Nothing Then pSistem = _pipe.Project.PipeSettings.GetPipeSystem(_pipe.PipeRoute.Model)
 
       If pSistem Is Nothing Then Return
 

@@ -196,7 +196,7 @@ Namespace Elements
             _Links.Add(item)
         End Sub
         Public Sub AddRange(connections As IEnumerable(Of PipeLink))
-            For Each item In connections
+            For Each item As PipeLink In connections
                 Me.Add(item)
             Next
         End Sub

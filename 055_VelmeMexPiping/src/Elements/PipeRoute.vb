@@ -542,6 +542,34 @@ Namespace Elements
       End Set
     End Property
 
+    ''' <summary>True when the route's start is joined to an element.</summary>
+    Public ReadOnly Property IsFromElementLoaded As Boolean
+      Get
+        Return FromElement IsNot Nothing
+      End Get
+    End Property
+
+    ''' <summary>True when the route's start is joined to no element.</summary>
+    Public ReadOnly Property IsFromElementUnloaded As Boolean
+      Get
+        Return FromElement Is Nothing
+      End Get
+    End Property
+
+    ''' <summary>True when the route's end is joined to an element.</summary>
+    Public ReadOnly Property IsToElementLoaded As Boolean
+      Get
+        Return ToElement IsNot Nothing
+      End Get
+    End Property
+
+    ''' <summary>True when the route's end is joined to no element.</summary>
+    Public ReadOnly Property IsToElementUnloaded As Boolean
+      Get
+        Return ToElement Is Nothing
+      End Get
+    End Property
+
     Public Overridable Function GetToElement(Optional pipes As IList(Of ConnectionPipe) = Nothing) As Element
       Return Nothing
     End Function
@@ -735,6 +763,15 @@ Namespace Elements
       End Get
     End Property
 
+
+    ''' <summary>
+    ''' The junction fittings of the route: the fittings where it joins other routes.
+    ''' </summary>
+    Public ReadOnly Property Joints As List(Of PipeFitting)
+      Get
+        Return Fittings(True).Where(Function(f) f.IsJunction).ToList
+      End Get
+    End Property
 
     ''' <summary>
     ''' Get all accessories of pipe route as <see cref="All"/> list
@@ -989,11 +1026,11 @@ Namespace Elements
         ' Link accessories are sized at the start element when it holds accessories, otherwise at
         ' the end element. Only one end is handled per pipe.
         If p.FromIPipeConnectableWithAccessories IsNot Nothing Then
-          For Each l In p.FromIPipeConnectableWithAccessories.PipeLinks
+          For Each l As PipeLink In p.FromIPipeConnectableWithAccessories.PipeLinks
             If l.Pipe Is p Then l.Accessories.SizeAccessories(Model.Port1, True)
           Next
         ElseIf p.ToIPipeConnectableWithAccessories IsNot Nothing Then
-          For Each l In p.ToIPipeConnectableWithAccessories.PipeLinks
+          For Each l As PipeLink In p.ToIPipeConnectableWithAccessories.PipeLinks
             If l.Pipe Is p Then l.Accessories.SizeAccessories(Model.Port1, True)
           Next
         Else

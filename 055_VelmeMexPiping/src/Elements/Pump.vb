@@ -19,6 +19,8 @@ Imports VectorDraw.Professional.vdPrimaries
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdFigures
 Imports VelmeMex.Math
+Imports Util = VelmeMex.Math.Util
+Imports Polyline = VelmeMex.Geometry.Polyline
 
 
 Namespace Elements
@@ -32,7 +34,7 @@ Public Class Pump
     Implements IHasProductReferences
     Implements IHasResources
     Implements INeedsInitialization
-    Implements ICountable
+    Implements ICountable, IBoqGroupable
 
 #Region "Default properties"
     Private _Point As New Point
@@ -1116,7 +1118,7 @@ Public Class Pump
     ''' <summary>
     ''' Pumps with the same model share this key, so they group into one bill of quantities line.
     ''' </summary>
-    Public ReadOnly Property BoqGroupingKey As String Implements ICountable.BoqGroupingKey
+    Public ReadOnly Property BoqGroupingKey As String Implements IBoqGroupable.BoqGroupingKey
         Get
             Return String.Format("{0} Pump", Me.Model.guid)
         End Get

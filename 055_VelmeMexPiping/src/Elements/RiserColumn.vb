@@ -84,7 +84,7 @@ Namespace Elements
                 ' already assigned. Me.Project must be set, since its Units select the library.
                 If Value = True Then
                     Dim pal As PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, _
-                                                                                                           Libraries.LibraryType.UserInstalled, Me.Project.Units)
+                                                                                                           VelmeMex.Libraries.LibraryType.UserInstalled, Me.Project.Units)
                     Dim tables1 As List(Of PipeAccessoryTable) = pal.FindAccessories(PipeAccessoryTable.PrimaryFunction.AutomaticAirVentValve, _
                                                                                        PipeAccessoryTable.ModeOfOperation.None, _
                                                                                        PipeAccessoryTable.AccessoryMaterial.None, _

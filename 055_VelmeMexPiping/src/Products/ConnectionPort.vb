@@ -105,7 +105,7 @@ Namespace Products
         ''' Port is the direction vector: its start is the connection point. BaselinePrecision is
         ''' the offset kept for angled connections (AngledConnectionOffset).
         ''' </summary>
-        Public Sub New(Port As Line, ModelConnection As ModelConnection, d As ModelConnection.Directions, ConnectionType As ConnectionTypes,
+        Public Sub New(Port As Line, ModelConnection As ModelConnection, d As ModelConnection.Directions, Optional ConnectionType As ConnectionTypes = ConnectionTypes.Undefined,
                        Optional RunningFluids As PipeRunningFluid = PipeRunningFluid.Undefined,
                        Optional color As Drawing.Color = Nothing,
                        Optional Name As String = "",
@@ -357,6 +357,94 @@ Namespace Products
             r.TranslateMatrix(tp.X, tp.Y, tp.Z)
             m.Multiply(r)
             Return m
+        End Function
+
+        ''' <summary>
+        ''' The port's 3D arrow: a shaft and a cone head, 5 cm long in all (converted to
+        ''' lengthUnit), at the port's point along its direction: out of the element for an outlet,
+        ''' into it for an inlet. The port's vector colour is used (red for an outlet, blue for an
+        ''' inlet when it has none); m, when given, is applied after the arrow is placed.
+        ''' </summary>
+        Public Function GetArrow3DFigures(doc As VectorDraw.Professional.vdObjects.vdDocument, lengthUnit As Integer, curveResolution As Integer,
+                                          Optional m As Matrix = Nothing) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            Dim result As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            If Me.Point Is Nothing Then Return result
+            Dim s As Double = 1
+            If lengthUnit > 0 AndAlso lengthUnit <> Units.Length.meter Then s = Units.UnitConverter.Convert(1.0, Units.Length.meter, lengthUnit)
+            Dim resolution = System.Math.Max(3, curveResolution)
+            Dim dir = UnitVector()
+            If FlowDirection = ModelConnection.Directions.Inlet Then dir = New Vector(-dir.x, -dir.y, -dir.z)
+            Dim color = If(VectorColor.IsEmpty OrElse VectorColor.A = 0, If(FlowDirection = ModelConnection.Directions.Inlet, Drawing.Color.Blue, Drawing.Color.Red), VectorColor)
+
+            Dim arrowLength = 0.05 * s, headLength = 0.015 * s
+            Dim shaftDiameter = 0.006 * s, headDiameter = 0.014 * s
+            ' An inlet arrow ends on the port's point, an outlet arrow starts there.
+            Dim start = Me.Point
+            Dim startX = start.X * s, startY = start.Y * s, startZ = start.Z * s
+            If FlowDirection = ModelConnection.Directions.Inlet Then
+                startX -= dir.x * arrowLength : startY -= dir.y * arrowLength : startZ -= dir.z * arrowLength
+            End If
+
+            Dim place As Matrix = RotationBetween(New Vector(0, 0, 1), dir)
+            place.Multiply(TranslationMatrix(startX, startY, startZ))
+            If m IsNot Nothing Then place.Multiply(m)
+            result.AddRange(Drawings.CommonSketches.GetTruncatedConeFigures(doc, shaftDiameter, shaftDiameter, arrowLength - headLength, color, resolution, place))
+
+            Dim head As Matrix = TranslationMatrix(0, 0, arrowLength - headLength)
+            head.Multiply(place)
+            result.AddRange(Drawings.CommonSketches.GetTruncatedConeFigures(doc, headDiameter, 0, headLength, color, resolution, head))
+            Return result
+        End Function
+
+        ''' <summary>
+        ''' The port's plan symbol at its point: a circle of the given radius (filled white when
+        ''' fillMainCircle), a triangle of triangleSize pointing the way the fluid flows (out of
+        ''' the element for an outlet, into it for an inlet; none for a vertical port) and an inner
+        ''' circle marking the connection. Pale and past sketches are drawn light grey;
+        ''' bringToFront gives the figures the top draw order.
+        ''' </summary>
+        Public Function GetSketch2D(doc As VectorDraw.Professional.vdObjects.vdDocument, radius As Double, triangleSize As Double,
+                                    drawMainCircle As Boolean, fillMainCircle As Boolean, bringToFront As Boolean, drawConnectionCircle As Boolean,
+                                    Optional sketchType As Architectural.Sketches.Sketcher2D.SketchType = Architectural.Sketches.Sketcher2D.SketchType.Normal) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            Dim result As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            If Me.Point Is Nothing Then Return result
+            Dim color = If(VectorColor.IsEmpty OrElse VectorColor.A = 0, If(FlowDirection = ModelConnection.Directions.Inlet, Drawing.Color.Blue, Drawing.Color.Red), VectorColor)
+            If sketchType = Architectural.Sketches.Sketcher2D.SketchType.Pale OrElse sketchType = Architectural.Sketches.Sketcher2D.SketchType.Past Then color = Drawing.Color.LightGray
+            Dim center As New gPoint(Me.Point.X, Me.Point.Y, 0)
+
+            If drawMainCircle Then
+                Dim circle As New VectorDraw.Professional.vdFigures.vdCircle(doc, center, radius)
+                circle.PenColor.SystemColor = color
+                If fillMainCircle Then
+                    circle.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid)
+                    circle.HatchProperties.FillColor.SystemColor = Drawing.Color.White
+                End If
+                result.Add(circle)
+            End If
+
+            Dim dir = UnitVector()
+            Dim planLength = System.Math.Sqrt(dir.x * dir.x + dir.y * dir.y)
+            If planLength > 0.000001 AndAlso triangleSize > 0 Then
+                Dim ux = dir.x / planLength, uy = dir.y / planLength
+                If FlowDirection = ModelConnection.Directions.Inlet Then ux = -ux : uy = -uy
+                Dim tip As New gPoint(center.x + ux * triangleSize, center.y + uy * triangleSize, 0)
+                Dim baseLeft As New gPoint(center.x - uy * triangleSize / 2, center.y + ux * triangleSize / 2, 0)
+                Dim baseRight As New gPoint(center.x + uy * triangleSize / 2, center.y - ux * triangleSize / 2, 0)
+                Dim triangle As New VectorDraw.Professional.vdFigures.vdPolyline(doc, New gPoints From {baseLeft, tip, baseRight, baseLeft})
+                triangle.PenColor.SystemColor = color
+                triangle.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid)
+                triangle.HatchProperties.FillColor.SystemColor = color
+                result.Add(triangle)
+            End If
+
+            If drawConnectionCircle Then
+                Dim inner As New VectorDraw.Professional.vdFigures.vdCircle(doc, center, radius / 2)
+                inner.PenColor.SystemColor = color
+                result.Add(inner)
+            End If
+
+            If bringToFront Then Architectural.Sketches.Sketcher2D.SetDrawOrder(result, "999")
+            Return result
         End Function
 
         Friend Function UnitVector() As Vector

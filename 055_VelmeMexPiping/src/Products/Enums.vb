@@ -60,6 +60,12 @@ Public Enum ManifoldAirVentValve
    Manual_AirVent_Valve_On_End_Piece
    Automatic_AirVentValve_Plus_Thermometer_On_End_Piece
    Manual_AirVent_Valve_Plus_Thermometer_On_End_Piece
+   ''' <summary>Other spellings, the drain-cock end pieces, and the side(s) of an apartment manifold that carry the vent.</summary>
+   Manual_AirVentValve_On_End_Piece = Manual_AirVent_Valve_On_End_Piece
+   Manual_Drain_Cock_Plus_Thermometer_On_End_Piece = 8
+   Manual_Air_VentValve_Plus_Drain_Cock_Plus_Thermometer_On_End_Piece = 9
+   Right = 10
+   Both = 11
 End Enum
 
 

@@ -24,6 +24,8 @@ Namespace Products
         Private ReadOnly _Has_Flow_Meters As New TBoolean(False, True, "", "", "Cat_Specific")
         Private ReadOnly _ShutOffValvesHandWheelColor As New TColor(Drawing.Color.Blue)
         Private ReadOnly _BalancingValvesCupColor As New TColor(Drawing.Color.Red)
+        Private ReadOnly _ShutOffValvePosition As New TInteger(SanitaryManifoldShutOffValvePosition.None, , , , , , "", "", True, "Cat_Specific")
+        Private _ValveKVs As New ValveKVs
 #End Region
 
 #Region "Constructors"
@@ -125,6 +127,30 @@ Namespace Products
             End Get
             Set(value As Drawing.Color)
                 _BalancingValvesCupColor.SystemColor = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' How the shut-off valves of a sanitary manifold sit on its ports.
+        ''' </summary>
+        Public Property ShutOffValvePosition As SanitaryManifoldShutOffValvePosition
+            Get
+                Return CType(_ShutOffValvePosition.Value, SanitaryManifoldShutOffValvePosition)
+            End Get
+            Set(value As SanitaryManifoldShutOffValvePosition)
+                _ShutOffValvePosition.Value = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The curve of the family's balancing valves: Kv against turns of the valve.
+        ''' </summary>
+        Public Property ValveKVs As ValveKVs
+            Get
+                Return _ValveKVs
+            End Get
+            Set(value As ValveKVs)
+                _ValveKVs = value
             End Set
         End Property
 

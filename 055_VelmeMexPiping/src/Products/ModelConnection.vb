@@ -1404,6 +1404,8 @@ Public Class ModelConnection
         Flange_EN_1092_Connection = 11
         PVC_glue = 21
         Push_Fit = 22
+        ''' <summary>Another name of Press_Connection.</summary>
+        Pressed_Connection = Press_Connection
     End Enum
 
     ''' <summary>

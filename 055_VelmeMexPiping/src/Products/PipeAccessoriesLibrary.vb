@@ -15,9 +15,9 @@ Namespace Products
         ''' <summary>
         ''' The products category this library is stored and cached under.
         ''' </summary>
-        Public Shared ReadOnly Property LibraryCategory As Categories
+        Public Shared ReadOnly Property LibraryCategory As VelmeMex.Products.Categories
             Get
-                Return Categories.PipeAccessories
+                Return VelmeMex.Products.Categories.PipeAccessories
             End Get
         End Property
 
@@ -46,6 +46,16 @@ Namespace Products
         Public ReadOnly Property AssemblyLists As TList(Of PipeAccessoryAssemblyList)
             Get
                 Return _AssemblyLists
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The categories of the library's families (each once, in library order); families
+        ''' without a multilingual category add none.
+        ''' </summary>
+        Public ReadOnly Property Categories As List(Of Models.CategoryMultilingual)
+            Get
+                Return GetAccessories.Select(Function(t) t.Category).OfType(Of Models.CategoryMultilingual).Distinct.ToList
             End Get
         End Property
 
@@ -81,7 +91,7 @@ Namespace Products
                                         ByVal threadType2 As ModelConnection.TypeOfThread) As List(Of PipeAccessoryTable)
             Return GetAccessories.Where(
                 Function(t) t.Function = [function] AndAlso
-                    (operation = PipeAccessoryTable.ModeOfOperation.None OrElse t.Operation = operation) AndAlso
+                    (operation = PipeAccessoryTable.ModeOfOperation.None OrElse t.OperationMode = operation) AndAlso
                     (material = PipeAccessoryTable.AccessoryMaterial.None OrElse t.Material = material) AndAlso
                     (ways = PipeAccessoryTable.NoOfWaysAndShape.None OrElse t.Ways = ways) AndAlso
                     (handle = PipeAccessoryTable.OperationHandleShape.None OrElse t.OperationHandle = handle) AndAlso

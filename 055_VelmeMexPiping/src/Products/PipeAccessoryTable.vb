@@ -262,6 +262,7 @@ Namespace Products
         Private ReadOnly _OperationHandle As New TInteger(0, , , , , , "", "", True, "Cat_Specific")
         Private ReadOnly _Material As New TInteger(0, , , , , , "", "", True, "Cat_Specific")
         Private ReadOnly _Operation As New TInteger(0, , , , , , "", "", True, "Cat_Specific")
+        Private ReadOnly _Code As New TString("", True, "", "", "Cat_Specific")
         Private ReadOnly _Use As New TInteger(0, , , , , , "", "", True, "Cat_Specific")
         Private ReadOnly _FlowLossCoefficient As New TInteger(0, , , , , , "", "", True, "Cat_Specific")
         Private ReadOnly _Connection1 As New TInteger(0, , , , , , "", "", True, "Cat_Specific")
@@ -356,7 +357,19 @@ Namespace Products
             End Set
         End Property
 
-        Public Property Operation As ModeOfOperation
+        ''' <summary>
+        ''' The family's catalogue code.
+        ''' </summary>
+        Public Property Code As String
+            Get
+                Return _Code.Value
+            End Get
+            Set(value As String)
+                _Code.Value = value
+            End Set
+        End Property
+
+        Public Property OperationMode As ModeOfOperation
             Get
                 Return CType(_Operation.Value, ModeOfOperation)
             End Get
@@ -517,7 +530,7 @@ Namespace Products
             Get
                 Dim res = New List(Of String)
                 res.AddRange(MyBase.TableVisibleProperties)
-                res.AddRange({"Function", "FunctionSecond", "Ways", "Material", "Operation", "OperationHandle", "HandleColor", "Use", "Modeler",
+                res.AddRange({"Function", "FunctionSecond", "Ways", "Material", "OperationMode", "OperationHandle", "HandleColor", "Use", "Modeler",
                               "Connection1", "Thread1", "ThreadType1", "Connection2", "Thread2", "ThreadType2", "FlowLossCoefficient"})
                 Return res
             End Get

@@ -65,6 +65,14 @@ Namespace Products
         Private ReadOnly _IsPreInsulation As New TBoolean(False, True, "", "", "Cat_Specific")
         Private ReadOnly _PreInsulationColor As New TColor(Drawing.Color.DimGray)
         Private ReadOnly _InsulationThickness As New TDouble(0, "", "N1", 0, Decimal.MaxValue, 1, "", "", True, "Cat_Specific")
+        Private ReadOnly _TypeOfGalvanisation As New TString("", True, "", "", "Cat_Specific")
+        Private ReadOnly _ThicknessOfGalvanisation As New TDouble(0, "μm", "N0", 0, Decimal.MaxValue, 1, "", "", True, "Cat_Specific")
+        Private ReadOnly _HeatExpansionCoefficient As New TDouble(0, "mm/(m·K)", "N4", 0, Decimal.MaxValue, 0.001D, "", "", True, "Cat_Specific")
+        Private ReadOnly _IndustrialSystemsApplicationField As New TBoolean(False, True, "", "", "Cat_Specific")
+        Private ReadOnly _HeatingSystemsApplicationField As New TBoolean(False, True, "", "", "Cat_Specific")
+        Private ReadOnly _CoolingSystemsApplicationField As New TBoolean(False, True, "", "", "Cat_Specific")
+        Private ReadOnly _SprinklerSystemsApplicationField As New TBoolean(False, True, "", "", "Cat_Specific")
+        Private ReadOnly _CompressedAirSystemsApplicationField As New TBoolean(False, True, "", "", "Cat_Specific")
 #End Region
 
 #Region "Constructors"
@@ -95,6 +103,92 @@ Namespace Products
             End Get
             Set(value As TubeMaterial)
                 _Material.Value = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The galvanisation of steel pipes (e.g. hot-dip), empty for pipes that have none.
+        ''' </summary>
+        Public Property TypeOfGalvanisation As String
+            Get
+                Return _TypeOfGalvanisation.Value
+            End Get
+            Set(value As String)
+                _TypeOfGalvanisation.Value = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The thickness of the galvanisation in μm.
+        ''' </summary>
+        Public Property ThicknessOfGalvanisation As Double
+            Get
+                Return _ThicknessOfGalvanisation.Value
+            End Get
+            Set(value As Double)
+                _ThicknessOfGalvanisation.Value = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The linear heat expansion coefficient α in mm per metre of pipe and kelvin.
+        ''' </summary>
+        Public Property HeatExpansionCoefficient As Double
+            Get
+                Return _HeatExpansionCoefficient.Value
+            End Get
+            Set(value As Double)
+                _HeatExpansionCoefficient.Value = value
+            End Set
+        End Property
+
+        ''' <summary>The family is fit for industrial systems.</summary>
+        Public Property IndustrialSystemsApplicationField As Boolean
+            Get
+                Return _IndustrialSystemsApplicationField.Value
+            End Get
+            Set(value As Boolean)
+                _IndustrialSystemsApplicationField.Value = value
+            End Set
+        End Property
+
+        ''' <summary>The family is fit for heating systems.</summary>
+        Public Property HeatingSystemsApplicationField As Boolean
+            Get
+                Return _HeatingSystemsApplicationField.Value
+            End Get
+            Set(value As Boolean)
+                _HeatingSystemsApplicationField.Value = value
+            End Set
+        End Property
+
+        ''' <summary>The family is fit for cooling systems.</summary>
+        Public Property CoolingSystemsApplicationField As Boolean
+            Get
+                Return _CoolingSystemsApplicationField.Value
+            End Get
+            Set(value As Boolean)
+                _CoolingSystemsApplicationField.Value = value
+            End Set
+        End Property
+
+        ''' <summary>The family is fit for sprinkler systems.</summary>
+        Public Property SprinklerSystemsApplicationField As Boolean
+            Get
+                Return _SprinklerSystemsApplicationField.Value
+            End Get
+            Set(value As Boolean)
+                _SprinklerSystemsApplicationField.Value = value
+            End Set
+        End Property
+
+        ''' <summary>The family is fit for compressed air systems.</summary>
+        Public Property CompressedAirSystemsApplicationField As Boolean
+            Get
+                Return _CompressedAirSystemsApplicationField.Value
+            End Get
+            Set(value As Boolean)
+                _CompressedAirSystemsApplicationField.Value = value
             End Set
         End Property
 

@@ -77,7 +77,7 @@ Public Class PumpModel
         _N.Value = value
       End Set
     End Property
-    Private _N As New TDoubleU(0, PhysicalMeasureTypes.RotationalSpeed, UnitDisplay:="N0")
+    Private _N As New TDoubleU(0, PhysicalMeasureTypes.RotationalSpeed, Format:="N0")
     Public Property W As Double
       Get
         Return _W.Value
@@ -86,7 +86,7 @@ Public Class PumpModel
         _W.Value = value
       End Set
     End Property
-    Private _W As New TDoubleU(0, PhysicalMeasureTypes.ElectricPower, UnitDisplay:="N2")
+    Private _W As New TDoubleU(0, PhysicalMeasureTypes.ElectricPower, Format:="N2")
     Public Property A As Double
       Get
         Return _A.Value
@@ -95,7 +95,7 @@ Public Class PumpModel
         _A.Value = value
       End Set
     End Property
-    Private _A As New TDoubleU(0, PhysicalMeasureTypes.ElectricCurrent, UnitDisplay:="N1")
+    Private _A As New TDoubleU(0, PhysicalMeasureTypes.ElectricCurrent, Format:="N1")
 
 #Region "Curve Points"
     Public Property V_POINT_H1 As Double
@@ -212,9 +212,9 @@ Public Class PumpModel
       DIM_L0 = 0
       DIM_L1 = 0
       Port1.DNViewUnits = ModelConnection.PipeDNViewUnits.Flange
-      Port1.DN_Enum = ModelConnection.ModelDNSchema.DN200
+      Port1.DN_Enum = ModelConnection.FlangeDN.DN200
       Port2.DNViewUnits = ModelConnection.PipeDNViewUnits.Flange
-      Port2.DN_Enum = ModelConnection.ModelDNSchema.DN250
+      Port2.DN_Enum = ModelConnection.FlangeDN.DN250
     End If
 
     'Velocities
@@ -403,7 +403,7 @@ Public Class PumpModel
       _VOLTAGE.Value = value
     End Set
   End Property
-  Private _VOLTAGE As New TDoubleU(230, PhysicalMeasureTypes.Voltage, UnitDisplay:="N0")
+  Private _VOLTAGE As New TDoubleU(230, PhysicalMeasureTypes.Voltage, Format:="N0")
   Public Property PHASES As Integer
     Get
       Return _PHASES.Value
@@ -412,7 +412,7 @@ Public Class PumpModel
       _PHASES.Value = value
     End Set
   End Property
-  Private _PHASES As New TInteger(DefaultValue:=1)
+  Private _PHASES As New TInteger(value:=1)
   Public Property FREQUENCY As Double
     Get
       Return _FREQUENCY.Value
@@ -421,7 +421,7 @@ Public Class PumpModel
       _FREQUENCY.Value = value
     End Set
   End Property
-  Private _FREQUENCY As New TDoubleU(50, PhysicalMeasureTypes.Frequency, UnitDisplay:="N0")
+  Private _FREQUENCY As New TDoubleU(50, PhysicalMeasureTypes.Frequency, Format:="N0")
   Public ReadOnly Property ElectricalSupply As String
     Get
       ' With the defaults this gives "1~230V50Hz".
@@ -439,7 +439,7 @@ Public Class PumpModel
       _Q_AXIS_MAX.Value = value
     End Set
   End Property
-  Private _Q_AXIS_MAX As New TDoubleU(10, PhysicalMeasureTypes.WorkCoefficientC, UnitDisplay:="N2", MinValue:=0)
+  Private _Q_AXIS_MAX As New TDoubleU(10, PhysicalMeasureTypes.WorkCoefficientC, Format:="N2", Min:=0)
   Public Property H_AXIS_MAX As Double
     Get
       Return _H_AXIS_MAX.Value
@@ -448,7 +448,7 @@ Public Class PumpModel
       _H_AXIS_MAX.Value = value
     End Set
   End Property
-  Private _H_AXIS_MAX As New TDoubleU(10, PhysicalMeasureTypes.WorkCoefficientA, UnitDisplay:="N2", MinValue:=0)
+  Private _H_AXIS_MAX As New TDoubleU(10, PhysicalMeasureTypes.WorkCoefficientA, Format:="N2", Min:=0)
   Public Property Q_AXIS_GRI As Double
     Get
       Return _Q_AXIS_GRI.Value
@@ -457,7 +457,7 @@ Public Class PumpModel
       _Q_AXIS_GRI.Value = value
     End Set
   End Property
-  Private _Q_AXIS_GRI As New TDoubleU(1, PhysicalMeasureTypes.WorkCoefficientC, UnitDisplay:="N2", MinValue:=0, IncrementValue:=0.5)
+  Private _Q_AXIS_GRI As New TDoubleU(1, PhysicalMeasureTypes.WorkCoefficientC, Format:="N2", Min:=0, Increment:=0.5)
   Public Property H_AXIS_GRI As Double
     Get
       Return _H_AXIS_GRI.Value
@@ -466,7 +466,7 @@ Public Class PumpModel
       _H_AXIS_GRI.Value = value
     End Set
   End Property
-  Private _H_AXIS_GRI As New TDoubleU(1, PhysicalMeasureTypes.WorkCoefficientA, UnitDisplay:="N2", MinValue:=0, IncrementValue:=0.5)
+  Private _H_AXIS_GRI As New TDoubleU(1, PhysicalMeasureTypes.WorkCoefficientA, Format:="N2", Min:=0, Increment:=0.5)
 #End Region
 
 #Region "Velocities"
@@ -503,7 +503,7 @@ Public Class PumpModel
       Return VelmeMex.Math.Util.kWTohp(MainPump_kW)
     End Get
   End Property
-  Private _MainPump_HPSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, propType:=SchemaInfo.PropType.Dimension, UnitDisplay:="N1")
+  Private _MainPump_HPSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, PropertyType:=SchemaInfo.PropType.Dimension, Format:="N1")
   Public ReadOnly Property ConnectionPortInlet As ConnectionPort
     Get
       ' DIM_L0 is treated as millimetres, and /2000 gives half the length in metres. For L0 = 180

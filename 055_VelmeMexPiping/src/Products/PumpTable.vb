@@ -224,7 +224,7 @@ Namespace Products
                 Return New String() {GetType(UI.pnlPumpModelSpecific).Name}
             End Get
         End Property
-        Public Overrides Function GetModelPanel(key As String, unitSystem As Global.Units, language As String) As IModelSpecificPanel
+        Public Overrides Function GetModelPanel(key As String, unitSystem As Global.VelmeMex.Units, language As String) As IModelSpecificPanel
             Select Case key
                 Case GetType(UI.pnlPumpModelSpecific).Name
                     Return New UI.pnlPumpModelSpecific(unitSystem, language)

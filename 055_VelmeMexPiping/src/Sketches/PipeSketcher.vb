@@ -211,7 +211,7 @@ Public Class PipeSketcher
         Return value
     End Function
 
-    Public Shared Function GetPipe2DSketch(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal selected As Boolean, units As Global.Units, ByVal sketchType As Sketcher2D.SketchType, pipe_settings As PipeSettings) As Sketch
+    Public Shared Function GetPipe2DSketch(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal selected As Boolean, units As Global.VelmeMex.Units, ByVal sketchType As Sketcher2D.SketchType, pipe_settings As PipeSettings) As Sketch
         Dim figs As New List(Of vdFigure)
         Dim color As Drawing.Color = If(selected, Green, pipe.Color)
         Dim fillColor As Drawing.Color = If(selected, Green, Drawing.Color.LightGray)
@@ -233,7 +233,7 @@ Public Class PipeSketcher
             ' In project-wide mode the project tag height and colour replace the pipe's own
             ' values.
             If pipe_settings.PipeRouteTagEnum = PipeSettings.ProjectShowPipeRouteTag.ToAllPipeRoutes Then
-                tSize = Convert.ToDouble(pipe_settings.TagTextHeight)
+                tSize = System.Convert.ToDouble(pipe_settings.TagTextHeight)
                 tColor = If(selected, Green, pipe_settings.TagTextColor)
             End If
             figs.AddRange(Util.GetTagFigures(doc, pipe.TagText, tSize, pipe.TagPoint, pipe.TagTextAngle, tColor, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerCen))
@@ -301,7 +301,7 @@ Public Class PipeSketcher
         Return figs
     End Function
 
-    Private Shared Function GetPipeActiveFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As Drawing.Color, units As Global.Units) As IEnumerable(Of vdFigure)
+    Private Shared Function GetPipeActiveFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As Drawing.Color, units As Global.VelmeMex.Units) As IEnumerable(Of vdFigure)
         Dim figs As New List(Of vdFigure)
 
         Dim pLine As Polyline = pipe.GetFinalPolyline2D()
@@ -369,12 +369,12 @@ Public Class PipeSketcher
         Dim figs As New List(Of vdFigure)
         If flexpipe.PipeRoute.ModelTable.IsPreInsulation And Not flexpipe.PipeRoute.ModelTable.IsCorrugatedPipe Then
             'means we have a preinsulated pipe and not a corrugated
-            AnyInsulationThickness = Global.Units.ConvertDimensionsToLength(flexpipe.PipeRoute.ModelTable.InsulationThickness, flexpipe.Project.Building.LengthUnit)
+            AnyInsulationThickness = Global.VelmeMex.Units.ConvertDimensionsToLength(flexpipe.PipeRoute.ModelTable.InsulationThickness, flexpipe.Project.Building.LengthUnit)
             AnyOffset = 0.05
             pipeFinalColor = flexpipe.PipeRoute.ModelTable.PreInsulationColor
         ElseIf flexpipe.PipeRoute.ModelTable.IsPreInsulation And flexpipe.PipeRoute.ModelTable.IsCorrugatedPipe Then
             'means we have a preinsulated pipe and corrugation
-            AnyInsulationThickness = Global.Units.ConvertDimensionsToLength(flexpipe.PipeRoute.ModelTable.InsulationThickness, flexpipe.Project.Building.LengthUnit)
+            AnyInsulationThickness = Global.VelmeMex.Units.ConvertDimensionsToLength(flexpipe.PipeRoute.ModelTable.InsulationThickness, flexpipe.Project.Building.LengthUnit)
             AnyCorrugationThickness = 0.002
             ' A pipe that is both preinsulated and corrugated gets a longer stub, 0.075 instead of
             ' 0.05.
@@ -433,8 +433,8 @@ Public Class PipeSketcher
         Dim pLine As Polyline = pipe.GetFinalPolyline3D
         ' The fillet is converted from metres into the building length unit, so 0.1 m becomes 100
         ' in millimetres. The minimum hatch length 0.005 m is converted the same way.
-        Dim fillet As Double = Global.Units.UnitConverter.Convert(pipe.FilletRadius, Unit.Length_meter, pipe.Floor.Building.LengthUnit)
-        Dim DefaultPipeHatchMinLengthPercent As Double = Global.Units.UnitConverter.Convert(0.005, Unit.Length_meter, pipe.Project.Building.LengthUnit)
+        Dim fillet As Double = Global.VelmeMex.Units.UnitConverter.Convert(pipe.FilletRadius, Units.Length.meter, pipe.Floor.Building.LengthUnit)
+        Dim DefaultPipeHatchMinLengthPercent As Double = Global.VelmeMex.Units.UnitConverter.Convert(0.005, Units.Length.meter, pipe.Project.Building.LengthUnit)
         Dim PipeColor As Drawing.Color = If(selected, Green, VelmeMex.Piping.Sketches.PipeSketcher.GetPipeColor(pipe.PipeRoute, pipe.PipeFluid))
 
         Dim PlainPipeColor As Drawing.Color = PipeColor
@@ -1085,8 +1085,8 @@ Public Class PipeSketcher
                                                      ByVal color As Drawing.Color, ByVal isInlet As Boolean) As List(Of vdFigure)
 
         Dim figs As New List(Of vdFigure)
-        Dim flechSize As Double = Global.Units.ConvertFromBaseUnit(0.006, lenUnit)
-        Dim beginingClearance As Double = Global.Units.ConvertFromBaseUnit(0.015, lenUnit)
+        Dim flechSize As Double = Global.VelmeMex.Units.ConvertFromBaseUnit(0.006, lenUnit)
+        Dim beginingClearance As Double = Global.VelmeMex.Units.ConvertFromBaseUnit(0.015, lenUnit)
         ' Arrow size and clearance are converted from base units, but the line-type scale is
         ' fixed.
         Dim ltsc As Double = 0.018

@@ -558,7 +558,7 @@ Public MustInherit Class Riser
         Dim Y0 = _Project.RiserSettings.Dy_Bet_Level
         ' Floors are stacked from the lowest elevation upward. The first line sits at
         ' Y_First_Level and each next one is Dy_Bet_Level higher.
-        For Each floor In _Project.Building.Floors_SortedByElevation
+        For Each floor As Architectural.Elements.Floor In _Project.Building.Floors_SortedByElevation
 
             Document.CreateLine(True, PenColors.BlackWhite, 1, "EPIPEDA", lineStartP, lineEndP, LineTypes.Bylayer)
 

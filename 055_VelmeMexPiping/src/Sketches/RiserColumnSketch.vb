@@ -147,7 +147,7 @@ Public Class RiserColumnSketch : Implements IRiserSketch
         Dim cp3 As gPoint = New gPoint(cp1.x, ytop)
         Dim cp4 As gPoint = cp3.Polar(0, Me.RiserSettings.DX_H1_R1)
         Dim vdblk As vdBlock
-        If (VelmeMex.Applications.Application.Current.Id = ApplicationTypes.BERSessionSystem) Then
+        If (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.IDs.BERSessionSystem) Then
             Me.RedVerticalLine = Me.Document.CreateLine(False, PenColors.BLACK, Me.RiserSettings.W_COLUMN, "H_SUPPLY", cp1, cp3, LineTypes.PhantomX2)
             Figures.Add(Me.RedVerticalLine)
 

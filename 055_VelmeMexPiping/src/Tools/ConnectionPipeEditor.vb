@@ -648,11 +648,11 @@ Namespace Tools
 
             For Each Vertex In Pipe.Polyline.Vertexes
                 If CType(Vertex, Point) = LineSegment.FromPoint Then
-                    PipeToDraw.Vertexes.Add(New Vertex(LinToFig.FromPoint.X, LinToFig.FromPoint.Y, 0, 0, PointUnitType.LV_UNITS_SURVEY))
+                    PipeToDraw.Vertexes.Add(New Vertex(LinToFig.FromPoint.X, LinToFig.FromPoint.Y, 0, 0, Units.Length.meter))
                 ElseIf CType(Vertex, Point) = LineSegment.ToPoint Then
-                    PipeToDraw.Vertexes.Add(New Vertex(LinToFig.ToPoint.X, LinToFig.ToPoint.Y, 0, 0, PointUnitType.LV_UNITS_SURVEY))
+                    PipeToDraw.Vertexes.Add(New Vertex(LinToFig.ToPoint.X, LinToFig.ToPoint.Y, 0, 0, Units.Length.meter))
                 Else
-                    PipeToDraw.Vertexes.Add(New Vertex(CType(Vertex, Point).X, CType(Vertex, Point).Y, 0, 0, PointUnitType.LV_UNITS_SURVEY))
+                    PipeToDraw.Vertexes.Add(New Vertex(CType(Vertex, Point).X, CType(Vertex, Point).Y, 0, 0, Units.Length.meter))
                 End If
             Next
 

@@ -17,6 +17,9 @@ Imports VelmeMex.Drawings.Constants
 Imports VectorDraw.Professional.Components
 Imports VelmeMex.Architectural.Tools
 Imports VelmeMex.Piping.Tools
+Imports ComboboxItem = VelmeMex.WindowsForms.Toolsets.ComboboxItem
+Imports Tooltip = VelmeMex.Architectural.UI.Tooltip
+Imports Rectangle = VelmeMex.Geometry.Rectangle
 
 Namespace Tools
     ''' <summary>

@@ -31,6 +31,8 @@ Imports VectorDraw.Render
 Imports vdControls
 Imports VelmeMex.TSystem
 Imports VelmeMex.Undo
+Imports Categories = VelmeMex.Products.Categories
+Imports Label = System.Windows.Forms.Label
 
 Namespace Tools
 Public MustInherit Class ManifoldTool
@@ -132,7 +134,7 @@ Public MustInherit Class ManifoldTool
     ''' </summary>
     Private ReadOnly Property AngleInRads As Double
         Get
-            Return Angle.DToR(Convert.ToDouble(DirectCast(Toolset.GetTool("ManAngle"), NumericUpDown).Value), False)
+            Return Angle.DToR(System.Convert.ToDouble(DirectCast(Toolset.GetTool("ManAngle"), NumericUpDown).Value), False)
         End Get
     End Property
 
@@ -289,7 +291,7 @@ Public MustInherit Class ManifoldTool
     ''' The preview is placed at the origin with angle 0 and no flat. ActionDraw relies on that
     ''' origin when it translates the sketch to the cursor.
     ''' </summary>
-    Public Sub Reset()
+    Public Sub Reset() Implements ITool.Reset
         _Point1 = Nothing
         _AngleInDegrees1 = 0.0
         If MyManifoldModel IsNot Nothing Then _ManifoldPreview = New Manifold(String.Empty, New Point(0, 0, 0, -1, -1), 0, 0.0, 0.0, MyManifoldModel, _Project.Building.ActiveFloor, Nothing, _Project)
@@ -415,7 +417,7 @@ Public MustInherit Class ManifoldTool
     ''' An empty selection leaves the grid untouched. Every selected element must be a Manifold, or
     ''' the cast throws.
     ''' </summary>
-    Public Sub InitializePropertyGrid(proGrid As XPropertyGrid, selection As List(Of Element))
+    Public Sub InitializePropertyGrid(proGrid As XPropertyGrid, selection As List(Of Element)) Implements ITool.InitializePropertyGrid
         If selection.Count = 1 Then InitializePropertyGridSingleItem(proGrid, DirectCast(selection.Single, Manifold))
         If selection.Count > 1 Then InitializePropertyGridMultipleItems(proGrid, selection.Cast(Of Manifold))
     End Sub
@@ -813,7 +815,7 @@ Public MustInherit Class ManifoldTool
     ''' Choosing a flat makes it the building's active flat. New manifolds use it unless they are
     ''' placed inside a room.
     ''' </summary>
-    Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements ITool.UpdateToolState
+    Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements ITool.UpdateMyToolset
         Toolset.UpdateToolState(toolkey, e)
 
         Select Case toolkey.ToLowerInvariant

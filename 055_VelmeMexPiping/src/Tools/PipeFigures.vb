@@ -112,14 +112,14 @@ Public Class PipeFigures
             Dim p3 As Geometry.Point = v2.Polar(ang + Math.PI, size).Polar(ang + Math.PI / 2, len1)
             Dim p4 As Geometry.Point = v2.Polar(ang + Math.PI, size).Polar(ang - Math.PI / 2, len1)
             fitDir = New Geometry.Line(p3, p4)
-            fig = fitDir.ToVdfigures(doc, color)
+            fig = New List(Of vdFigure) From {fitDir.ToVdline(doc, color)}
             ret.AddRange(fig)
 
             ang = v2.GetAngle(v3)
             p3 = v2.Polar(ang, size).Polar(ang + Math.PI / 2, len1)
             p4 = v2.Polar(ang, size).Polar(ang - Math.PI / 2, len1)
             fitDir = New Geometry.Line(p3, p4)
-            fig = fitDir.ToVdfigures(doc, color)
+            fig = New List(Of vdFigure) From {fitDir.ToVdline(doc, color)}
             ret.AddRange(fig)
         Next
         Return ret

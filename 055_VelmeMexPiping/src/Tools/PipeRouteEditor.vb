@@ -109,7 +109,7 @@ Public Class PipeRouteEditor
         Dim GasBoilerNames As String() = {"VelmeMex.Plumbing.Elements.GasBoiler"}
         ' The match is on full runtime type names of elements on the last drawn point list.
         ' Renaming or moving the boiler class silently stops the match.
-        Dim GasBoilerConnections As List(Of String) = (From p In pipeTool.PointLists.Last() Select e = p.TopMostElement Where e IsNot Nothing Select e.GetType().ToString()).Distinct().ToList()
+        Dim GasBoilerConnections As List(Of String) = (From p In pipeTool.PointLists.Last() Select e = p.TopMostElement Where e IsNot Nothing Select typeName = e.GetType().ToString()).Distinct().ToList()
         'Σαν join:
         Return GasBoilerNames.Any(Function(f) GasBoilerConnections.Contains(f))
     End Function
@@ -416,7 +416,7 @@ Public Class PipeRouteEditor
     Public Shared Sub ShowPipeRouteFittingsList(pRoute As PipeRoute)
 
         Dim Lom_surveyor As New QuantityEstimation.Surveyor(Of QuantityEstimation.Item)
-        For Each pFitting As PipeFitting In pRoute(True)
+        For Each pFitting As PipeFitting In pRoute.Fittings(True)
             ' Fittings with no accessory table or model have no Zeta and are left out of the list.
             If pFitting.AccessoryTable Is Nothing OrElse pFitting.AccessoryModel Is Nothing Then Continue For
 

@@ -137,7 +137,7 @@ Public Class PipeSnapTests
         End If
         ' Starting from a non-vertical pipe, only perpendicular branches are offered: 90 or 270
         ' from its last segment.
-        If cnt = 1 AndAlso points(0).ElementType = Products.ConnectionPort.ConnectionTypes.OnConnectionPipe Then
+        If cnt = 1 AndAlso TypeOf points(0) Is Elements.ConnectionPoint AndAlso CType(points(0), Elements.ConnectionPoint).ElementType = Products.ConnectionPort.ConnectionTypes.OnConnectionPipe Then
             Dim seg As Geometry.Line
             seg = CType(points(0).TopMostElement, Elements.ConnectionPipe).Polyline.LastSegment
             If seg.IsVertical3D = False Then

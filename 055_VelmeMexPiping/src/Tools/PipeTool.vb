@@ -28,6 +28,8 @@ Imports VectorDraw.Professional.Control
 Imports VectorDraw.Professional.vdCollections
 Imports VectorDraw.Professional.vdPrimaries
 Imports Vertex = VelmeMex.Geometry.Vertex
+Imports ComboboxItem = VelmeMex.WindowsForms.Toolsets.ComboboxItem
+Imports Tooltip = VelmeMex.Architectural.UI.Tooltip
 
 Namespace Tools
     ''' <summary>
@@ -703,8 +705,8 @@ Namespace Tools
             ' Only rigid and flexible tables are offered here; the drainage entry of the map is
             ' never selected by this method.
             Dim category = If(pipe.Material = ConnectionPipe.PipeMaterials.Rigid, Categories.PipeTables, Categories.PipeFlexTables)
-            Dim tables = pipe.Project.Models(map(category))
-            Dim frm As New frmSelectProjectProducts(category, tables, pipe.Project)
+            Dim tables = pipe.Project.PipesCollection(map(category))
+            Dim frm As New frmSelectProjectProducts(category, tables, DirectCast(pipe.Project, VelmeMex.Products.IProjectWithProducts))
             ' The dialog opens on the route's current model. Returns Nothing when the dialog is
             ' not confirmed.
             If frm.ShowDialog(pipe.PipeRoute.Model) = DialogResult.OK Then Return CType(frm.SelectedModel, PipeModel)
@@ -1607,7 +1609,7 @@ Namespace Tools
         End Sub
         Public Shared Function EditUserElevations(userElevations As IList(Of UserElevation)) As DialogResult
             Dim lang As Dictionary(Of String, String) = ResourceFiles.LoadLocalizedObjectInfo("UserElevation", Application.Current.Language)
-            Dim uesg As New pnlGridEditor(userElevations, {"Name", "Elevation", "Color"}, {}, WindowsForms.Infragistics.Grids.GridMode.Dialog, lang)
+            Dim uesg As New pnlGridEditor(DirectCast(userElevations, IList), {"Name", "Elevation", "Color"}, {}, WindowsForms.Infragistics.Grids.GridMode.Dialog, lang)
             Dim ffrc As New frmGenericDialog("User Elevations", "Architectural\user_elevations_16.png", uesg, Application.Current.Language)
             ffrc.Size = New Size(300, 250)
             Dim dpiar As DialogResult = ffrc.ShowDialog

@@ -26,6 +26,7 @@ Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
 Imports VectorDraw.Render
+Imports Tooltip = VelmeMex.Architectural.UI.Tooltip
 
 Namespace Tools
 ''' <summary>
@@ -36,7 +37,7 @@ Public MustInherit Class PumpTool : Implements ITool
 
     Public Event Deactivate(ElementsCreated As List(Of Element)) Implements ITool.Deactivate
     Public Event UndoableCommand(cmd As Undo.Command) Implements ITool.UndoableCommand
-    Public Event UpdateVisualisedToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements ITool.UpdateVisualisedToolset
+    Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 
     Private _vd As vdControls.vdFramedControl
     Private document As vdDocument
@@ -169,12 +170,12 @@ Public MustInherit Class PumpTool : Implements ITool
         End If
     End Sub
 
-    Public Sub Reset()
+    Public Sub Reset() Implements ITool.Reset
         FillMatchingPipes(True)
         SetCursor(CursorType.Cross)
     End Sub
 
-    Public Sub DeactivateTool()
+    Public Sub DeactivateTool() Implements ITool.DeactivateTool
         Reset()
         document.Redraw(True)
         ' Passes Nothing as the element list. Placed pumps are reported through UndoableCommand.

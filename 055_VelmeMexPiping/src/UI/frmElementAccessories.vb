@@ -339,7 +339,7 @@ Public Class frmElementAccessories
 	End Property
 
 	Private Sub SetIcons()
-		Icon = Imaging.GetIcon("Products\ballvalve16.png")
+		Icon = Imaging.Utils.GetIcon("Products\ballvalve16.png")
 		PictureNoAccessories.Image = GetImage("common\about_32.png")
 		cmnuAddToPipe.Image = GetImage("Common\ArrowNext_16x16.png")
 		cmnuAddFromLibrary.Image = GetImage("Common\LibraryBrowse16.png")

@@ -217,16 +217,16 @@ Public Class pnlHydronicNetwork
 
     End Sub
 
-    Public Event GenericEvent(ByVal key As String, ByVal data As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 
 #End Region
 
 #Region " ToolSet "
 
-    Public Event DeleteRibbonGroupTools(ByVal sender As Object, ByVal e As System.EventArgs) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
-    Public Event GetTool(ByVal sender As Object, ByVal e As WindowsForms.Toolsets.GetToolEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ByVal sender As Object, ByVal e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Public Event FocusRibbonTab(ByVal sender As Object, ByVal RibbonTabKey As String) Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
+    Public Event DeleteRibbonGroupTools As WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event GetTool As WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements WindowsForms.Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Public Event FocusRibbonTab As WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
 
     ''' <summary>
     ''' Built on first access and cached for the lifetime of the panel.
@@ -277,7 +277,7 @@ Public Class pnlHydronicNetwork
 #Region " Actions "
 
 
-    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys)
+    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements IReceivesActions.ProcessKeyStroke
 
     End Sub
 
@@ -285,7 +285,7 @@ Public Class pnlHydronicNetwork
     ''' Cancels any running VectorDraw command and toggles capture to release the mouse; any
     ''' exception is ignored.
     ''' </summary>
-    Public Sub EndVDAction()
+    Public Sub EndVDAction() Implements VelmeMex.WindowsForms.IPanelWithVdraw.EndVDAction
         Try
             vdHydronic.ActiveDocument.CommandAction.Cancel()
             vdHydronic.ActiveDocument.ActionControl.Capture = True

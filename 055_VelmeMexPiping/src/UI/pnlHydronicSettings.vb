@@ -6,6 +6,7 @@ Imports VelmeMex.Piping.Elements
 Imports VelmeMex.Piping.UI
 Imports VelmeMex.Applications.WindowsForms
 Imports VelmeMex.WindowsForms.Toolsets
+Imports ComboBoxItem = VelmeMex.WindowsForms.ComboBoxItem
 
 Namespace UI
 
@@ -15,15 +16,15 @@ Namespace UI
         Private _Units As Units
 
         Public Event DataChanged(sender As Command, arg As Object) Implements IDataChanger.DataChanged
-        Public Event GenericEvent(obj As Object, e As VelmeMex.WindowsForms.GenericEventArgs) Implements VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
+        Public Event GenericEvent As VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
 
-        Public Event GetTool(Key As String, ByRef Tool As VelmeMex.WindowsForms.Toolsets.ToolBase) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetTool
-        Public Event UpdateVisualisedToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
-        Public Event DeleteRibbonGroup(RibbonGroup As VelmeMex.WindowsForms.Toolsets.RibbonGroup) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
-        Public Event FocusRibbonTab(ToolKey As String) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
+        Public Event GetTool As VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetTool
+        Public Event UpdateVisualisedToolset As VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
+        Public Event DeleteRibbonGroup As VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+        Public Event FocusRibbonTab As VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
 
 
-        Public Sub UpdateMyToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs)
+        Public Sub UpdateMyToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateMyToolset
             Me._toolset.UpdateToolState(ToolKey, e)
         End Sub
 
@@ -104,7 +105,7 @@ Namespace UI
             Me.LabelInformatiomFireProtection.Image = Utils.GetImage("Common\information_32.png")
         End Sub
 
-        Public Sub UpdateControls(Optional arg As Object = Nothing) Implements IDataChanger.UpdateControls
+        Public Sub UpdateControls(Optional arg As Object = Nothing)
             UnitsFunctions.ChangeUnitLabelsToProjectUnits(_Units, Me)
             Me._xControls.Update("")
         End Sub

@@ -13,6 +13,7 @@ Imports VelmeMex.Undo
 Imports VelmeMex.DataTypes
 Imports VelmeMex.Reflection
 Imports VelmeMex.Libraries
+Imports WaitForm = VelmeMex.WindowsForms.WaitForm
 
 Namespace UI
 ''' <summary>
@@ -300,7 +301,7 @@ Public Class pnlPipingSystems
     ''' <summary>
     ''' Undo and redo commands call this back with the root node so the tree follows the data.
     ''' </summary>
-    Public Sub LoadTreeNodes(Optional ByVal rootNode As Object = Nothing) Implements IReceivesActions.LoadTreeNodes
+    Public Sub LoadTreeNodes(Optional ByVal rootNode As Object = Nothing)
         If rootNode Is Nothing Then Exit Sub
         Dim root As TreeNode = rootNode
 
@@ -333,13 +334,13 @@ Public Class pnlPipingSystems
         _RigidPSysNode.Tag = Me
         _RigidPSysNode.ContextMenuStrip = cmnuTree
 
-        If Application.Current.Id = Application.ApplicationIDs.Timologisi Or Application.Current.Id = Application.ApplicationIDs.Ducted_Fan_Coil_Units Then
+        If Application.Current.Id = VelmeMex.Applications.IDs.Timologisi Or Application.Current.Id = VelmeMex.Applications.IDs.Ducted_Fan_Coil_Units Then
             _FlexPSysNode = _RootNode.Nodes.Add("PSystemsFlexible", MyStrings("FlexiblePipingSystems"), "PSystemFolder", "PSystemFolder")
             _FlexPSysNode.Tag = Me
             _FlexPSysNode.ContextMenuStrip = cmnuTree
         End If
 
-        If Application.Current.Id = Application.ApplicationIDs.Ducted_Fan_Coil_Units Then
+        If Application.Current.Id = VelmeMex.Applications.IDs.Ducted_Fan_Coil_Units Then
             _DrainagePSysNode = _RootNode.Nodes.Add("PSystemsDrainage", MyStrings("DrainagePipingSystems"), "PSystemFolder", "PSystemFolder")
             _DrainagePSysNode.Tag = Me
             _DrainagePSysNode.ContextMenuStrip = cmnuTree
@@ -454,7 +455,7 @@ Public Class pnlPipingSystems
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         MyToolset.UpdateToolState(ToolKey, e)
     End Sub
 
@@ -462,7 +463,7 @@ Public Class pnlPipingSystems
     ''' Ribbon tool keys and context-menu item names both come here and are compared in lower case.
     ''' Unknown commands are ignored, and the result is always True.
     ''' </summary>
-    Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action, IDataChanger.Action
+    Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
         Select Case cmd.ToLowerInvariant
             Case "afterundo", "afterredo"
                 UpdateControls()
@@ -791,10 +792,10 @@ Public Class pnlPipingSystems
         ' hose tables are not. A category outside these four keys throws.
         Dim lookup As Dictionary(Of Categories, Func(Of IEnumerable(Of ModelTable))) =
             New Dictionary(Of Categories, Func(Of IEnumerable(Of ModelTable))) From {
-                {Categories.PipeHose, Function() ActiveProject.PipeTables(PipeTable.TubeType.FlexibleAirDuct)},
-                {Categories.PipeFlexible, Function() ActiveProject.PipeTables(PipeTable.TubeType.Flexible)},
-                {Categories.PipeDrainage, Function() ActiveProject.PipeTables(PipeTable.TubeType.Drainage).Where(Function(p) ActivePSystem.IsPipeMaterialCompatible(p.Material)).ToList},
-                {Categories.PipeRigid, Function() ActiveProject.PipeTables(PipeTable.TubeType.Rigid).Where(Function(p) ActivePSystem.IsPipeMaterialCompatible(p.Material)).ToList}
+                {Categories.PipeHose, Function() ActiveProject.GetPipeTables(PipeTable.TubeType.FlexibleAirDuct)},
+                {Categories.PipeFlexible, Function() ActiveProject.GetPipeTables(PipeTable.TubeType.Flexible)},
+                {Categories.PipeDrainage, Function() ActiveProject.GetPipeTables(PipeTable.TubeType.Drainage).Where(Function(p) ActivePSystem.IsPipeMaterialCompatible(p.Material)).ToList},
+                {Categories.PipeRigid, Function() ActiveProject.GetPipeTables(PipeTable.TubeType.Rigid).Where(Function(p) ActivePSystem.IsPipeMaterialCompatible(p.Material)).ToList}
             }
         Dim selCat As New List(Of ModelTable)(lookup(cat).Invoke)
 

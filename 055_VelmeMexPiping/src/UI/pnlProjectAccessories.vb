@@ -16,12 +16,12 @@ Public Class pnlProjectAccessories
     ''' <summary>
     ''' Needed for events defined in ATbaseShowTools to work
     ''' </summary>
-    Public Event FocusRibbonTab(ByVal TabKey As String) Implements IHasToolSet.FocusRibbonTab
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
 
     ''' <summary>
     ''' Raised when from other parts of the software someone must get a reference of this tool
     ''' </summary>
-    Public Event GetTool(ByVal ToolSetKey As String, ByVal ToolKey As String, ByRef Tool As WindowsForms.Toolsets.Tool) Implements IHasToolSet.GetTool
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
 
     ''' <summary>
     ''' Raised when a ribbonGroup changes visibility
@@ -34,7 +34,7 @@ Public Class pnlProjectAccessories
     ''' <param name="ToolSetKey">The key of the toolset that has the ribbons</param>
     ''' <param name="RibbonKey">The key of the ribbons that groups must be deleted</param>
     ''' <param name="ExcludeGroupKeys">Keys that should NOT be deleted</param>
-    Public Event DeleteRibbonGroupTools(ByVal ToolSetKey As String, ByVal RibbonKey As String, ByVal ExcludeGroupKeys As List(Of String)) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 #End Region
 
 #Region "IRaisesGenericEvent Events"
@@ -416,7 +416,7 @@ Public Class pnlProjectAccessories
 
     End Sub
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateToolState
+    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ToolSet.UpdateToolState(ToolKey, e)
         EnableDisableTools()
     End Sub

@@ -13,7 +13,7 @@ Public Class pnlRigidPipingSettings
     Implements IDataChanger, IHasHelp, ILocalizable, IRaisesGenericEvent
 
     Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged
-    Public Event GenericEvent(name As String, arg As Object, sender As Object) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
     Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
         Get
             Return Localization.ResourceFiles.GetResxFiles(Me.Name)

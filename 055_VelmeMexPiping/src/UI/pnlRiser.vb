@@ -180,11 +180,11 @@ Public Class pnlRiser
 
 
     Public Event DataChanged(cmd As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
-    Public Event DeleteRibbonGroupTools(groupKey As String, toolKeys As String()) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
-    Public Event FocusRibbonTab(tabKey As String) Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
-    Public Event GetTool(lToolName As String, ByRef tool As WindowsForms.Toolsets.Tool) Implements WindowsForms.Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(control As WindowsForms.Toolsets.IHasToolSet) Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Public Event GenericEvent(param1 As Object, param2 As Object) Implements WindowsForms.IRaisesGenericEvent.GenericEvent
+    Public Event DeleteRibbonGroupTools As WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
+    Public Event GetTool As WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements WindowsForms.Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Public Event GenericEvent As WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements WindowsForms.IRaisesGenericEvent.GenericEvent
 
     Private WithEvents _xpGrid As XPropertyGrid
     Private Sub _xpGrid_ChangedData(sender As XControl, cmd As Undo.Command, propertyItem As PropertiesGrid.PropData, boundObject As Object) Handles _xpGrid.ChangedData
@@ -246,7 +246,7 @@ Public Class pnlRiser
     Public Overridable Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.UpdateMyToolset
     End Sub
 
-    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements VelmeMex.WindowsForms.IPanelWithVdraw.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements IReceivesActions.ProcessKeyStroke
     End Sub
 
     Public Sub EndVDAction() Implements WindowsForms.IPanelWithVdraw.EndVDAction

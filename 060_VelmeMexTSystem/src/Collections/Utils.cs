@@ -24,6 +24,18 @@ namespace VelmeMex.TSystem.Collections
     }
 
     /// <summary>
+    /// The item to select once the given one is removed from the list: the one after it, or the
+    /// one before it when it is the last; default (null) when it is the only one or not in the list.
+    /// </summary>
+    public static T ToBeSelectedAfterRemoval<T>(IList<T> items, T removed)
+    {
+      if (items == null) return default(T);
+      int i = items.IndexOf(removed);
+      if (i < 0 || items.Count < 2) return default(T);
+      return i + 1 < items.Count ? items[i + 1] : items[i - 1];
+    }
+
+    /// <summary>
     /// The items in reverse order, as a new list: {a, b, c} gives {c, b, a}.
     /// </summary>
     public static List<T> Invert<T>(IEnumerable<T> items) => items == null ? new List<T>() : items.Reverse().ToList();

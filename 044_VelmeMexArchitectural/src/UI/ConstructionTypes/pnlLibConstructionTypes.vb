@@ -240,7 +240,7 @@ Public Class pnlLibConstructionTypes
     ''' Me("key", args) resolves here. With no _Controls, the key comes back marked as missing
     ''' instead of throwing.
     ''' </summary>
-    Private Default ReadOnly Property _Strings(p1 As String, ParamArray param() As String) As String
+    Default Friend ReadOnly Property _Strings(p1 As String, ParamArray param() As String) As String
         Get
             If _Controls IsNot Nothing Then
                 Dim S As String = _Controls.GetMergedString(p1, param)
@@ -1184,7 +1184,7 @@ Public Class pnlLibConstructionTypes
 
     Private Sub treeOne_MouseDown(sender As Object, e As MouseEventArgs)
         If e.Button <> MouseButtons.Left Then Return
-        Dim tv As TreeView = CType(sender, TreeView)
+        Dim tv As System.Windows.Forms.TreeView = CType(sender, System.Windows.Forms.TreeView)
         Dim n As TreeNode = tv.GetNodeAt(e.X, e.Y)
         If n Is Nothing OrElse n.Tag Is Nothing Then Return
 
@@ -1225,7 +1225,7 @@ Public Class pnlLibConstructionTypes
     End Sub
 
     Private Sub treeTwo_DragOver(sender As Object, e As DragEventArgs)
-        Dim tv As TreeView = CType(sender, TreeView)
+        Dim tv As System.Windows.Forms.TreeView = CType(sender, System.Windows.Forms.TreeView)
         ' Drops are accepted only on Category nodes. Over types or empty space the effect stays
         ' None and DragDrop is not raised.
         e.Effect = DragDropEffects.None
@@ -1247,7 +1247,7 @@ Public Class pnlLibConstructionTypes
     End Sub
 
     Private Sub treeTwo_DragDrop(sender As Object, e As DragEventArgs)
-        Dim tv As TreeView = CType(sender, TreeView)
+        Dim tv As System.Windows.Forms.TreeView = CType(sender, System.Windows.Forms.TreeView)
         Dim p As Point = New Point(e.X, e.Y)
         p = tv.PointToClient(p)
         Dim n As TreeNode = tv.GetNodeAt(p)

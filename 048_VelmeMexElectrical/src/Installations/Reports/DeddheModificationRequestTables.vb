@@ -72,7 +72,7 @@ Public Class DeddheModificationRequestTables
         Private Sub InitializeRequestedSuppliesTable(l As Object, d As InitializeLayoutEventArgs)
             Dim columns As List(Of UltraGridColumn) = d.Layout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).ToList
             columns.ForEach(Sub(c) c.CellAppearance.ForeColor = Color.Red)
-            d.Layout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Last.Style = ColumnStyle.CheckBox
+            d.Layout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Last.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.CheckBox
         End Sub
 
         Private Sub InitializeEquipmentSummaryTable(l As Object, d As InitializeLayoutEventArgs)

@@ -80,18 +80,18 @@ Namespace Installations.Reports
             End With
 
             'Styles *****************************************************************************
-            Dim whiteBG As New Style("White", TSystem.Style.StyleType.Paragraph, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0,
+            Dim whiteBG As New Style("White", Documents.Style.StyleType.Paragraph, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0,
                                              System.Drawing.Color.White, System.Drawing.Color.Black)
-            Dim whiteBGDouble As New Style("White", TSystem.Style.StyleType.Paragraph, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0)
+            Dim whiteBGDouble As New Style("White", Documents.Style.StyleType.Paragraph, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0)
 
             Doc.Styles.Add(whiteBG)
             Doc.Styles.Add(whiteBGDouble)
 
             'Styles *****************************************************************************
-            Dim SmallArial As New Style("SmallArial", TSystem.Style.StyleType.Paragraph, "Arial", 7, Style.HorizontalAlignments.Center, False, False, False, 0, 0) 'small arial style for notes
+            Dim SmallArial As New Style("SmallArial", Documents.Style.StyleType.Paragraph, "Arial", 7, Style.HorizontalAlignments.Center, False, False, False, 0, 0) 'small arial style for notes
             ' These two styles are passed directly to cells and paragraphs and are not added to
             ' Doc.Styles.
-            Dim ArialNoSpace As New Style("ArialNoSpace", TSystem.Style.StyleType.Paragraph, "Arial", 9, Style.HorizontalAlignments.Center, False, False, False, 0, 0)
+            Dim ArialNoSpace As New Style("ArialNoSpace", Documents.Style.StyleType.Paragraph, "Arial", 9, Style.HorizontalAlignments.Center, False, False, False, 0, 0)
 
             ' The width arrays for this table and the ones below each add up to 100.
             Dim tbl As New Documents.Table(Doc.Sections(0).PageNetWidth, New Single() {100})
@@ -105,7 +105,7 @@ Namespace Installations.Reports
 
             Dim tbl0 As New Documents.Table(Doc.Sections(0).PageNetWidth, New Single() {60, 40})
 
-            tbl0.AddCell("<b>ΔΗΛΩΣΗ ΕΞΟΥΣΙΟΔΟΤΗΣΗ ΚΑΤΑΝΑΛΩΤΗ</b>", ArialNoSpace, Color.Empty, TSystem.Style.HorizontalAlignments.Center, TSystem.Style.VerticalAlignments.Middle, 2, 1, 0.02, 0.02, 0.02, 0.02, 0, 0, 0, 0)
+            tbl0.AddCell("<b>ΔΗΛΩΣΗ ΕΞΟΥΣΙΟΔΟΤΗΣΗ ΚΑΤΑΝΑΛΩΤΗ</b>", ArialNoSpace, Color.Empty, Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Middle, 2, 1, 0.02, 0.02, 0.02, 0.02, 0, 0, 0, 0)
             ' Placeholder cell so the addressee block falls into the next grid position.
             tbl0.AddCell(" ", Nothing, Nothing)
             ' An empty visit number prints its label with nothing after it, leaving room to write
@@ -141,15 +141,15 @@ Namespace Installations.Reports
             Dim tbl1 As New Documents.Table(Doc.Sections(0).PageNetWidth, New Single() {75, 25})
 
             ' The empty 75 cell pushes the signature block into the narrow right-hand column.
-            tbl1.AddCell("", Nothing, Nothing, , TSystem.Style.VerticalAlignments.Middle)
+            tbl1.AddCell("", Nothing, Nothing, , Documents.Style.VerticalAlignments.Middle)
             tbl1.AddCell(FormData.GetFieldValue("Τόπος-ημερομηνία Ο Καταναλωτής") & vbCrLf &
                          "(τόπος - ημερομηνία)" & vbCrLf &
-                         "Ο Καταναλωτής", ArialNoSpace, Color.Empty, TSystem.Style.HorizontalAlignments.Center, TSystem.Style.VerticalAlignments.Middle)
+                         "Ο Καταναλωτής", ArialNoSpace, Color.Empty, Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Middle)
             tbl1.ClearBorders()
             Doc.Add(tbl1)
 
             ' The heading repeats here to open the installer's half of the form.
-            Dim P04 As New Documents.Paragraph("<b>ΔΗΛΩΣΗ ΕΞΟΥΣΙΟΔΟΤΗΣΗ ΚΑΤΑΝΑΛΩΤΗ</b>", ArialNoSpace, TSystem.Style.HorizontalAlignments.Center)
+            Dim P04 As New Documents.Paragraph("<b>ΔΗΛΩΣΗ ΕΞΟΥΣΙΟΔΟΤΗΣΗ ΚΑΤΑΝΑΛΩΤΗ</b>", ArialNoSpace, Documents.Style.HorizontalAlignments.Center)
             Doc.Add(P04)
 
             Dim P05 As New Documents.Paragraph("Ο " & FormData.GetFieldValue("Εγκαταστάτης") & " ηλεκτρολόγος - εγκαταστάτης, κάτοχος αδείας με στοιχεία: " & vbCrLf &
@@ -168,10 +168,10 @@ Namespace Installations.Reports
 
             Dim tbl2 As New Documents.Table(Doc.Sections(0).PageNetWidth, New Single() {75, 25})
 
-            tbl2.AddCell("", Nothing, Nothing, , TSystem.Style.VerticalAlignments.Middle)
+            tbl2.AddCell("", Nothing, Nothing, , Documents.Style.VerticalAlignments.Middle)
             tbl2.AddCell(FormData.GetFieldValue("Τόπος-ημερομηνία Ο Εγκαταστάτης") & vbCrLf &
                          "(τόπος - ημερομηνία)" & vbCrLf &
-                         "O Εγκαταστάτης", ArialNoSpace, Color.Empty, TSystem.Style.HorizontalAlignments.Center, TSystem.Style.VerticalAlignments.Middle)
+                         "O Εγκαταστάτης", ArialNoSpace, Color.Empty, Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Middle)
             tbl2.ClearBorders()
             Doc.Add(tbl2)
 

@@ -44,7 +44,7 @@ Namespace Installations.Reports
       t.AddCell(ReplaceZero(cir.Measurement.RCDImess, "N1"))
       t.AddCell(ReplaceZero(cir.Measurement.RCDVmess, "N1"))
       Select Case _IP.AccordingToIndex
-        Case InspectionProtocol.Norm.ELOT60364
+        Case Installations.InspectionProtocol.Norm.ELOT60364
           t.AddCell(FaultLoopData(cir.Measurement.Zs, cir.Measurement.Ik))
 
           t.AddCell(VoltageDropData(cir.Measurement.ZLine, cir.Measurement.DU))
@@ -73,7 +73,7 @@ Namespace Installations.Reports
         t.AddCell(ReplaceZero(e.Measurement.RCDImess, "N1"))
         t.AddCell(ReplaceZero(e.Measurement.RCDVmess, "N1"))
         Select Case _IP.AccordingToIndex
-          Case InspectionProtocol.Norm.ELOT60364
+          Case Installations.InspectionProtocol.Norm.ELOT60364
             t.AddCell(FaultLoopData(e.Measurement.Zs, e.Measurement.Ik))
 
             t.AddCell(VoltageDropData(e.Measurement.ZLine, e.Measurement.DU))
@@ -99,7 +99,7 @@ Namespace Installations.Reports
         t.AddCell(ReplaceZero(cir.Measurement.RCDVmess, "N1"))
 
         Select Case _IP.AccordingToIndex
-          Case InspectionProtocol.Norm.ELOT60364
+          Case Installations.InspectionProtocol.Norm.ELOT60364
             t.AddCell(FaultLoopData(cir.Measurement.Zs, cir.Measurement.Ik))
 
             t.AddCell(VoltageDropData(cir.Measurement.ZLine, cir.Measurement.DU))
@@ -147,7 +147,7 @@ Namespace Installations.Reports
           t.AddCell(ReplaceZero(cir.Measurement.RCDVmess, "N1"))
 
           Select Case _IP.AccordingToIndex
-            Case InspectionProtocol.Norm.ELOT60364
+            Case Installations.InspectionProtocol.Norm.ELOT60364
               t.AddCell(FaultLoopData(cir.Measurement.Zs, cir.Measurement.Ik))
               t.AddCell(VoltageDropData(cir.Measurement.ZLine, cir.Measurement.DU))
             Case Else
@@ -181,7 +181,7 @@ Namespace Installations.Reports
             t.AddCell(ReplaceZero(e.Measurement.RCDVmess, "N1"))
 
             Select Case _IP.AccordingToIndex
-              Case InspectionProtocol.Norm.ELOT60364
+              Case Installations.InspectionProtocol.Norm.ELOT60364
                 t.AddCell(FaultLoopData(e.Measurement.Zs, e.Measurement.Ik))
 
                 t.AddCell(VoltageDropData(e.Measurement.ZLine, e.Measurement.DU))
@@ -209,7 +209,7 @@ Namespace Installations.Reports
             t.AddCell(ReplaceZero(cir.Measurement.RCDVmess, "N1"))
 
             Select Case _IP.AccordingToIndex
-              Case InspectionProtocol.Norm.ELOT60364
+              Case Installations.InspectionProtocol.Norm.ELOT60364
                 t.AddCell(FaultLoopData(cir.Measurement.Zs, cir.Measurement.Ik))
                 t.AddCell(VoltageDropData(cir.Measurement.ZLine, cir.Measurement.DU))
               Case Else
@@ -257,7 +257,7 @@ Namespace Installations.Reports
                 t.AddCell(ReplaceZero(cir.Measurement.RCDImess, "N1"))
                 t.AddCell(ReplaceZero(cir.Measurement.RCDVmess, "N1"))
                 Select Case _IP.AccordingToIndex
-                  Case InspectionProtocol.Norm.ELOT60364
+                  Case Installations.InspectionProtocol.Norm.ELOT60364
                     t.AddCell(FaultLoopData(cir.Measurement.Zs, cir.Measurement.Ik))
                     t.AddCell(VoltageDropData(cir.Measurement.ZLine, cir.Measurement.DU))
                   Case Else

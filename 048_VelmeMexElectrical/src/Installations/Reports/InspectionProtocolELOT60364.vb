@@ -129,13 +129,13 @@ Namespace Installations.Reports
             ' A norm not listed here adds no checklist or testing tables, but the measurement and
             ' sign-off tables still follow.
             Select Case _IP.AccordingToIndex
-                Case InspectionProtocol.Norm.ELOT60364
+                Case Installations.InspectionProtocol.Norm.ELOT60364
                     e.Add(GetELOT60364OpticalInspectionTable())
                     e.Add(GetELOT60364TestingsTable())
-                Case InspectionProtocol.Norm.ELOTHD384
+                Case Installations.InspectionProtocol.Norm.ELOTHD384
                     e.Add(GetELOTHD384OpticalInspectionTable())
                     e.Add(GetELOTHD384TestingsTable())
-                Case InspectionProtocol.Norm.KEHE
+                Case Installations.InspectionProtocol.Norm.KEHE
                     e.Add(GetΚΕΗΕOpticalInspectionTable())
                     e.Add(GetKEHETestingsTable())
             End Select
@@ -194,10 +194,10 @@ Namespace Installations.Reports
             Dim t As New Table(PageNetWidth, New Single() {82, 18}) 'each line-formation of the table's column
             With t
                 Select Case _IP.AccordingToIndex
-                    Case InspectionProtocol.Norm.ELOT60364
+                    Case Installations.InspectionProtocol.Norm.ELOT60364
                         .AddCell("<b>Πρωτόκολλο Ελέγχου Εσωτερικής Ηλεκτρικής Εγκατάστασης κατά ΕΛΟΤ 60364 </b>",
                     Arial11, , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                    Case InspectionProtocol.Norm.ELOTHD384
+                    Case Installations.InspectionProtocol.Norm.ELOTHD384
                         .AddCell("<b>Πρωτόκολλο Ελέγχου Εσωτερικής Ηλεκτρικής Εγκατάστασης κατά ΕΛΟΤ HD 384 </b>",
                     Arial11, , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                     ' Any norm other than the two above gets the KEHE title.
@@ -236,14 +236,14 @@ Namespace Installations.Reports
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
 
                 Select Case _IP.AccordingToIndex
-                    Case InspectionProtocol.Norm.ELOT60364
+                    Case Installations.InspectionProtocol.Norm.ELOT60364
                         .AddCell("<b>Αρχικός έλεγχος </b>",, , , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                        .AddCell(CheckBox(_YDE.CheckType = YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
-                    Case InspectionProtocol.Norm.ELOTHD384
+                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                    Case Installations.InspectionProtocol.Norm.ELOTHD384
                         .AddCell("<b>Αρχικός έλεγχος *</b>" & vbCrLf &
                                  "<sub>(*) Με τους περιορισμούς της παραγράφου 5 του άρθρου 6</sub>",,, , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                        .AddCell(CheckBox(_YDE.CheckType = YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
-                    Case InspectionProtocol.Norm.KEHE
+                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                    Case Installations.InspectionProtocol.Norm.KEHE
                         ' KEHE prints no initial-inspection row. Two empty cells fill that row, so
                         ' the following label/checkbox pairs stay in their columns.
                         .AddCell("",, , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
@@ -252,15 +252,15 @@ Namespace Installations.Reports
                 ' This runs after the norm-specific row, so those cells lose their borders too.
                 .ClearBorders()
                 .AddCell("<b>Τακτικός Επανέλεγχος </b>",,, , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                .AddCell(CheckBox(_YDE.CheckType = YDE.YDECheckType.NewYDERegularInspection),, , Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDERegularInspection),, , Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                 .AddCell("<b>Έκτακτος έλεγχος </b>",,, , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                .AddCell(CheckBox(_YDE.CheckType = YDE.YDECheckType.NewYDEExtraOrdinaryInspection),, , Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0.0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection),, , Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0.0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                 .AddCell("<b>Αιτία έκτακτου ελέγχου:</b>",, , , VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
                 Dim s = "(προσδιορίστε)..............................................."
                 ' The reason prints only for an extraordinary inspection with a reason filled in.
                 ' Otherwise the dotted prompt is left for handwriting. In VB a Nothing string
                 ' equals "", so a missing reason also gives the prompt.
-                .AddCell(If(_YDE.ExtraOrdinaryInspectionReason = "" Or Not _YDE.CheckType = YDE.YDECheckType.NewYDEExtraOrdinaryInspection, s, "<b><i>" & _YDE.ExtraOrdinaryInspectionReason & "</i></b>"),,, , VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
+                .AddCell(If(_YDE.ExtraOrdinaryInspectionReason = "" Or Not _YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection, s, "<b><i>" & _YDE.ExtraOrdinaryInspectionReason & "</i></b>"),,, , VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
 
             End With
             Return t

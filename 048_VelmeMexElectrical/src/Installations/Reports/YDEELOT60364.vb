@@ -279,16 +279,16 @@ Namespace Installations.Reports
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Left
                 .Cell_ActiveVerticalAlignment = Style.VerticalAlignments.Center
                 .AddCell($"<b>ΑΡΧΙΚΟΣ ΕΛΕΓΧΟΣ</b>{vbCrLf}", , , , , , , , , , , 0.1, 0.05, 0.15, 0.05).BorderRight = 0
-                .AddCell(CheckBox(_YDE.CheckType = YDE.YDECheckType.NewYDEInitialInspection), , , , , , , , , , , 0.1, 0.05, 0.15, 0.05).BorderLeft = 0
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection), , , , , , , , , , , 0.1, 0.05, 0.15, 0.05).BorderLeft = 0
                 .AddCell("<b>ΤΑΚΤΙΚΟΣ ΕΠΑΝΕΛΕΓΧΟΣ</b>", , , , , , , , , , , 0.1, 0.05, 0.15, 0.05).BorderRight = 0
-                .AddCell(CheckBox(_YDE.CheckType = YDE.YDECheckType.NewYDERegularInspection), , , , , , , , , , , 0.1, 0.05, 0.15, 0.05).BorderLeft = 0
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDERegularInspection), , , , , , , , , , , 0.1, 0.05, 0.15, 0.05).BorderLeft = 0
                 .AddCell("<b>ΕΚΤΑΚΤΟΣ ΕΛΕΓΧΟΣ</b>", , , , , , 0, , 0, , 0, 0.1, 0.05, 0.15, 0.05)
-                .AddCell(CheckBox(_YDE.CheckType = YDE.YDECheckType.NewYDEExtraOrdinaryInspection), , , , , , , , 0, 0, , 0.1, 0.05, 0.15, 0.05)
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection), , , , , , , , 0, 0, , 0.1, 0.05, 0.15, 0.05)
                 .Cell_ActiveStyle = Times10
                 .AddCell("<b>Αιτία έκτακτου ελέγχου:</b>", , , , , 2, , 0, 0, , , 0.05, 0.05, 0.15, 0.05)
                 ' For an extraordinary inspection the stored reason takes the place of the two
                 ' dotted rows. Otherwise the dotted rows are left for a handwritten reason.
-                If _YDE.CheckType = YDE.YDECheckType.NewYDEExtraOrdinaryInspection Then
+                If _YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection Then
                     .AddCell(_YDE.ExtraOrdinaryInspectionReason, , , , , 2, 2, 0, , , , 0.05, 0.05, 0.15, 0.05)
                 Else
                     .AddCell("........................................", , , , , 2, , 0, 0, , , 0.05, 0.05, 0.15, 0.05)
@@ -613,12 +613,12 @@ Namespace Installations.Reports
                 .AddCell(CheckBox(_YDE.MonogrammikaPinakonCheck), , , Style.HorizontalAlignments.Center, , , , 0.02, 0.02, 0, 0.02)
 
                 '3. Πρωτόκολλο(ά) ελέγχου: KEHE
-                .AddCell(" <b>3.</b> Πρωτόκολλο(ά) ελέγχου: KEHE " + If(_IP.AccordingToIndex = InspectionProtocol.Norm.KEHE, $"(σελ {totalPages})", $"σελ..."), , , , , , , 0, 0, 0.02, 0)
-                .AddCell(CheckBox(_IP.AccordingToIndex = InspectionProtocol.Norm.KEHE), , , Style.HorizontalAlignments.Center, , , , 0, 0, 0, 0.02)
+                .AddCell(" <b>3.</b> Πρωτόκολλο(ά) ελέγχου: KEHE " + If(_IP.AccordingToIndex = Installations.InspectionProtocol.Norm.KEHE, $"(σελ {totalPages})", $"σελ..."), , , , , , , 0, 0, 0.02, 0)
+                .AddCell(CheckBox(_IP.AccordingToIndex = Installations.InspectionProtocol.Norm.KEHE), , , Style.HorizontalAlignments.Center, , , , 0, 0, 0, 0.02)
                 'ΕΛΟΤ HD 384 - ΕΛΟΤ 60364
-                .AddCell($"  ΕΛΟΤ HD 384 {If(_IP.AccordingToIndex = InspectionProtocol.Norm.ELOTHD384, $"(σελ {totalPages})", $"σελ...")}  {CheckBox(_IP.AccordingToIndex = InspectionProtocol.Norm.ELOTHD384)} " +
-                          $"ΕΛΟΤ 60364 {If(_IP.AccordingToIndex = InspectionProtocol.Norm.ELOT60364, $"(σελ {totalPages})", $"σελ...")}", , , , , , , 0, 0, 0.02, 0)
-                .AddCell(CheckBox(_IP.AccordingToIndex = InspectionProtocol.Norm.ELOT60364), , , Style.HorizontalAlignments.Center, , , , 0, 0, 0, 0.02)
+                .AddCell($"  ΕΛΟΤ HD 384 {If(_IP.AccordingToIndex = Installations.InspectionProtocol.Norm.ELOTHD384, $"(σελ {totalPages})", $"σελ...")}  {CheckBox(_IP.AccordingToIndex = Installations.InspectionProtocol.Norm.ELOTHD384)} " +
+                          $"ΕΛΟΤ 60364 {If(_IP.AccordingToIndex = Installations.InspectionProtocol.Norm.ELOT60364, $"(σελ {totalPages})", $"σελ...")}", , , , , , , 0, 0, 0.02, 0)
+                .AddCell(CheckBox(_IP.AccordingToIndex = Installations.InspectionProtocol.Norm.ELOT60364), , , Style.HorizontalAlignments.Center, , , , 0, 0, 0, 0.02)
                 .Cell_ActiveStyle = Times6
                 .AddCell("  <i>(σύμφωνα με τα άρθρα 3 και 4 της παρούσας)</i>", , , , , 2, , 0, 0, 0.02, 0.02)
 

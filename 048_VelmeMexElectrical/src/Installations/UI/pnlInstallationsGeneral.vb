@@ -484,11 +484,11 @@ Public Class pnlInstallationsGeneral
 
 
             Manager.Instance.ProductCategories.ForEach(Sub(c)
-                                                           .Images.Add(c.ToString, Utils.GetImage(Manager.Instance.ImageName(c)))
+                                                           .Images.Add(c.ToString, VelmeMex.Imaging.Utils.GetImage(Manager.Instance.ImageName(c)))
                                                            ' Every category needs both keys.
                                                            ' SetNodeAppearanceAsDefault turns an image key such
                                                            ' as "Transformer" into "DefTransformer".
-                                                           .Images.Add("Def" & c.ToString, Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", Utils.OverlayPosition.NW))
+                                                           .Images.Add("Def" & c.ToString, Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.NW))
                                                        End Sub)
 
         End With

@@ -395,7 +395,7 @@ Partial Public Class pnlProjectOutputYDE
 
     Private Function GetSaveFileDialog(fileType As FileType) As SaveFileDialog
 
-        Dim filename = $"{IO.Path.GetFileNameWithoutExtension(_Project.FileName)} - Φάκελος ΥΔΕ"
+        Dim filename = $"{System.IO.Path.GetFileNameWithoutExtension(_Project.FileName)} - Φάκελος ΥΔΕ"
         Dim sfd As New SaveFileDialog() With {
             .Filter = If(fileType = FileType.PDF, "PDF Files (*.pdf)|*.pdf", "RTF Files (*.rtf)|*.rtf"),
             .Title = Strings("CaptionProjectOutput"),
@@ -490,7 +490,7 @@ Partial Public Class pnlProjectOutputYDE
         ' a previous dossier at this path is emptied before production starts. Any exception,
         ' including a bad path or denied access, is reported as the file being open.
         Try
-            Dim InputStream As New System.IO.FileStream(saveFileDialog1.FileName, IO.FileMode.Create)
+            Dim InputStream As New System.IO.FileStream(saveFileDialog1.FileName, System.IO.FileMode.Create)
             InputStream.Close()
             Return False
         Catch ex As Exception
@@ -780,8 +780,8 @@ Partial Public Class pnlProjectOutputYDE
         End If
 
         ' An empty ExportFolder makes CreateDirectory throw an ArgumentException.
-        If Not IO.Directory.Exists(folderPath) Then
-            IO.Directory.CreateDirectory(folderPath)
+        If Not System.IO.Directory.Exists(folderPath) Then
+            System.IO.Directory.CreateDirectory(folderPath)
         End If
 
         Dim nof As String = $"{_Project.Name} Υπόμνημα συμβόλων μονογραμικών σχεδίων"
@@ -839,7 +839,7 @@ Partial Public Class pnlProjectOutputYDE
         ' "..._symbolslegend_page_2". Identical paths in tempFiles would get the same index and
         ' overwrite each other.
         Dim validFileName As String = FileSystem.RemoveBadCharactersFromFileName($"{_Project.Code}_singleline_symbolslegend_page_{tempFiles.IndexOf(file)}")
-        Dim filepath As String = IO.Path.Combine(folderPath, $"{validFileName}{extension}")
+        Dim filepath As String = System.IO.Path.Combine(folderPath, $"{validFileName}{extension}")
 
         FileSystem.CopyFile(file, filepath)
     End Sub
@@ -861,7 +861,7 @@ Partial Public Class pnlProjectOutputYDE
             ' overwrite each other's pages. Example: code "E1", ShortName "ΓΠ", page 2 gives
             ' "E1_ΓΠ_singleline_page_2.dwg". Pages count from 1 here.
             Dim validFileName As String = FileSystem.RemoveBadCharactersFromFileName($"{_Project.Code}_{switchBoard.ShortName}_singleline_page_{pagenr}")
-            Dim filepath As String = IO.Path.Combine(folderPath, $"{validFileName}{extension}")
+            Dim filepath As String = System.IO.Path.Combine(folderPath, $"{validFileName}{extension}")
             _Singleliner.Document.SaveAs(filepath, autoCADVersion)
         Next
 

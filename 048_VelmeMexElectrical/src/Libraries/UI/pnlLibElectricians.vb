@@ -355,7 +355,7 @@ Partial Public Class pnlLibElectricians
         Dim File As String
 
         File = "C:\VelmeMex\PanelCADInst\Database\PanelUserLibraries.MDB"
-        If IO.File.Exists(File) Then
+        If System.IO.File.Exists(File) Then
             Dim DS As DataSet = Nothing
             If IO.File.Exists(File) Then
                 ' Any failure to read the old database counts as "no old electricians".

@@ -145,7 +145,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
 
         _xGridPackages = New XGrid(GridPackages, GridMode.SelectionWithMultipleSelection, Application.Current.Language, _Controls.Translations, "ElectricalInstallations\" & Name, GridPackagesVisibleColumns)
         _xGridPackages.SetInitiateGridMethod(AddressOf InitiateGrid)
-        Dim Lbl As Label = VelmeMex.Applications.WindowsForms.Controls.AddCaptionLabel(L("PV panel indicative image", "Ενδεικτική εικόνα Φ/Β πανέλου"), SplitTwoImages.Panel1, picImage1)
+        Dim Lbl As System.Windows.Forms.Label = VelmeMex.Applications.WindowsForms.Controls.AddCaptionLabel(L("PV panel indicative image", "Ενδεικτική εικόνα Φ/Β πανέλου"), SplitTwoImages.Panel1, picImage1)
         Lbl.Font = New Drawing.Font(Lbl.Font, FontStyle.Bold)
         ' The caption labels are kept so UpdateImages can retitle them with the selected models.
         _label1 = Lbl
@@ -495,8 +495,8 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         UpdateImages()
     End Sub
 
-    Private _label1 As Label
-    Private _label2 As Label
+    Private _label1 As System.Windows.Forms.Label
+    Private _label2 As System.Windows.Forms.Label
 
     Private Sub GridPackages_DoubleClickRow(sender As Object, e As DoubleClickRowEventArgs) Handles GridPackages.DoubleClickRow
         ' Selecting the matching tree node raises AfterSelect, which opens the package in its

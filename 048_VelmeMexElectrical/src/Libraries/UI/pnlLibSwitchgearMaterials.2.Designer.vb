@@ -57,7 +57,7 @@ Namespace Libraries.UI
         Friend WithEvents tabSCHNEIDERPicture As UltraTabPageControl
         Friend WithEvents picSCHNEIDER As PictureBox
         Friend WithEvents tabSCHRACKPicture As UltraTabPageControl
-        Friend WithEvents picSCHRANK As PictureBox
+        Friend WithEvents picSCHRACK As PictureBox
         Friend WithEvents tabSIEMENSPicture As UltraTabPageControl
         Friend WithEvents picSIEMENS As PictureBox
     End Class

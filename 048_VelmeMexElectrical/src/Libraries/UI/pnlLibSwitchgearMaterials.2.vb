@@ -60,7 +60,7 @@ Partial Public Class pnlLibSwitchgearMaterials
     ''' Falls back to a "&lt;key&gt; not found" text when _Controls does not exist yet, so a caption
     ''' lookup never fails on a null list.
     ''' </summary>
-    Private ReadOnly Property _Strings(ByVal p1 As String, ByVal ParamArray param() As String) As String
+    Default Protected ReadOnly Property _Strings(ByVal p1 As String, ByVal ParamArray param() As String) As String
         Get
             If _Controls IsNot Nothing Then
                 Return _Controls.GetMergedString(p1, param)
@@ -142,6 +142,20 @@ Partial Public Class pnlLibSwitchgearMaterials
         End Get
     End Property
 
+
+    ''' <summary>The edition the code also calls Seldevo: the same test as IsAlphasmart.</summary>
+    Private ReadOnly Property IsSeldevo As Boolean
+        Get
+            Return IsAlphasmart
+        End Get
+    End Property
+
+    ''' <summary>The intermediate library-editing build, by its other name (AlphasmartIntermediateVersion).</summary>
+    Private ReadOnly Property SeldevoIntermediateVersion As Boolean
+        Get
+            Return AlphasmartIntermediateVersion
+        End Get
+    End Property
 
     Private ReadOnly Property IsAlphasmart As Boolean
         Get

@@ -109,7 +109,7 @@ Partial Class pnlLibSwitchgearMaterials
         Me.tabSCHNEIDERPicture = New Infragistics.Win.UltraWinTabControl.UltraTabPageControl()
         Me.picSCHNEIDER = New System.Windows.Forms.PictureBox()
         Me.tabSCHRACKPicture = New Infragistics.Win.UltraWinTabControl.UltraTabPageControl()
-        Me.picSCHRANK = New System.Windows.Forms.PictureBox()
+        Me.picSCHRACK = New System.Windows.Forms.PictureBox()
         Me.tabSIEMENSPicture = New Infragistics.Win.UltraWinTabControl.UltraTabPageControl()
         Me.picSIEMENS = New System.Windows.Forms.PictureBox()
         Me.GridDetails = New Infragistics.Win.UltraWinGrid.UltraGrid()
@@ -165,7 +165,7 @@ Partial Class pnlLibSwitchgearMaterials
         Me.tabSCHNEIDERPicture.SuspendLayout()
         CType(Me.picSCHNEIDER, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabSCHRACKPicture.SuspendLayout()
-        CType(Me.picSCHRANK, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.picSCHRACK, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabSIEMENSPicture.SuspendLayout()
         CType(Me.picSIEMENS, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.GridDetails, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -384,20 +384,20 @@ Partial Class pnlLibSwitchgearMaterials
         '
         'tabSCHRACKPicture
         '
-        Me.tabSCHRACKPicture.Controls.Add(Me.picSCHRANK)
+        Me.tabSCHRACKPicture.Controls.Add(Me.picSCHRACK)
         Me.tabSCHRACKPicture.Location = New System.Drawing.Point(-10000, -10000)
         Me.tabSCHRACKPicture.Name = "tabSCHRACKPicture"
         Me.tabSCHRACKPicture.Size = New System.Drawing.Size(228, 256)
         '
-        'picSCHRANK
+        'picSCHRACK
         '
-        Me.picSCHRANK.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.picSCHRANK.Location = New System.Drawing.Point(0, 0)
-        Me.picSCHRANK.Name = "picSCHRANK"
-        Me.picSCHRANK.Size = New System.Drawing.Size(228, 256)
-        Me.picSCHRANK.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.picSCHRANK.TabIndex = 3
-        Me.picSCHRANK.TabStop = False
+        Me.picSCHRACK.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.picSCHRACK.Location = New System.Drawing.Point(0, 0)
+        Me.picSCHRACK.Name = "picSCHRACK"
+        Me.picSCHRACK.Size = New System.Drawing.Size(228, 256)
+        Me.picSCHRACK.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.picSCHRACK.TabIndex = 3
+        Me.picSCHRACK.TabStop = False
         '
         'tabSIEMENSPicture
         '
@@ -1155,7 +1155,7 @@ Partial Class pnlLibSwitchgearMaterials
         Me.tabSCHNEIDERPicture.ResumeLayout(False)
         CType(Me.picSCHNEIDER, System.ComponentModel.ISupportInitialize).EndInit()
         Me.tabSCHRACKPicture.ResumeLayout(False)
-        CType(Me.picSCHRANK, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.picSCHRACK, System.ComponentModel.ISupportInitialize).EndInit()
         Me.tabSIEMENSPicture.ResumeLayout(False)
         CType(Me.picSIEMENS, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.GridDetails, System.ComponentModel.ISupportInitialize).EndInit()

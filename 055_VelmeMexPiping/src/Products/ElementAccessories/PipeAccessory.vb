@@ -37,7 +37,7 @@ Namespace Products.ElementAccessories
 		''' <summary>
 		''' Identificador único del accesorio. NO modificar!!
 		''' </summary>
-		Public Property guid As Guid
+		Public Property guid As Guid Implements ISerializable.guid
 			Get
 				Return _guid
 			End Get
@@ -322,14 +322,14 @@ Namespace Products.ElementAccessories
 		''' <summary>
 		''' Gestión de listas de cálculos
 		''' </summary>
-		Public Sub SetError(err As String)
+		Public Sub SetError(err As String) Implements IHasErrorInfo.SetError
 			_errInfo.SetError(err)
 		End Sub
 
 		''' <summary>
 		''' Gestión de listas de cálculos
 		''' </summary>
-		Public Sub SetPropertyError(propertyPath As String, err As String)
+		Public Sub SetPropertyError(propertyPath As String, err As String) Implements IHasErrorInfo.SetPropertyError
 			_errInfo.SetPropertyError(propertyPath, err)
 		End Sub
 

@@ -24,7 +24,7 @@ Public Class PipeAccessoryCollection
     ''' </summary>
     Public Sub New(items As IEnumerable(Of PipeAccessory), Optional AllowNonStraight As Boolean = True)
         MyBase.New()
-        For Each item In items
+        For Each item As PipeAccessory In items
             Add(item)
         Next
         Me.AllowNonStraight = AllowNonStraight
@@ -386,17 +386,17 @@ Public Class PipeAccessoryCollection
         End Get
     End Property
 
-    Default Public ReadOnly Property Item_err(columnName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
+    Public ReadOnly Property Item_err(columnName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
         Get
             Return _errInfo.Item(columnName)
         End Get
     End Property
 
-    Public Sub CheckForErrors() Implements DataTypes.IHasErrorInfo.CheckForErrors
+    Public Sub CheckForErrors()
         ' The check runs only when a debugger is attached; otherwise the errors already set stay
         ' as they are.
         If Not System.Diagnostics.Debugger.IsAttached Then Exit Sub
-        Dim local As New Localization.LocalizedStrings(Localization.ResourceFiles.LoadLocalizedObjectInfo("Products.ModelConnection", CType(Applications.Application.Current, Applications.Application(Of DataProject)).Language), "Localized resources")
+        Dim local As New Localization.LocalizedStrings(Localization.ResourceFiles.LoadLocalizedObjectInfo("Products.ModelConnection", Applications.Application.Current.Language), "Localized resources")
         SetError("")
         Dim errCount As Integer = 0
         Dim lastPortModel As ModelConnection = ElementPort.ModelConnection
@@ -410,11 +410,11 @@ Public Class PipeAccessoryCollection
             Dim nextPortModel As ModelConnection = If(index = Count - 1, PipePortModel, Item(index + 1).InletPort)
             If nextPortModel Is Nothing Then Continue For
             Dim errInlet As List(Of ModelConnection.ModelConnectionErrors) = PipeAccessory.InletPort.CheckPortConnections(lastPortModel)
-            For Each err In errInlet
+            For Each err As ModelConnection.ModelConnectionErrors In errInlet
                 PropName &= local("ModelConnectionErrors." & err.ToString()) & vbCrLf
             Next
             Dim errOutlet As List(Of ModelConnection.ModelConnectionErrors) = PipeAccessory.OutletPort.CheckPortConnections(nextPortModel)
-            For Each err In errOutlet
+            For Each err As ModelConnection.ModelConnectionErrors In errOutlet
                 PropName &= local("ModelConnectionErrors." & err.ToString()) & vbCrLf
             Next
             ' All inlet and outlet messages go together, one per line, into both the fitting's

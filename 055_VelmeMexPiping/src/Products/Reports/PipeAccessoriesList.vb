@@ -3,6 +3,7 @@ Imports VelmeMex.Documents
 Imports VelmeMex.Imaging
 Imports VelmeMex.Localization
 Imports VelmeMex.Products
+Imports Utils = VelmeMex.Imaging.Utils
 
 Namespace Products.Reports
     Public Class PipeAccessoriesList
@@ -36,7 +37,7 @@ Namespace Products.Reports
             _Families.AddRange(families)
         End Sub
 
-        Public Sub InitializeHeaderFooter() Implements IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             Dim PageText As String = L("Page", "Σελίδα")
             Dim FromText As String = L("from", "από")
             InitializeHeaderFooterForProjectReport(_Doc, _Logo, _OfficeName, _FooterDate, _ProjectName,

@@ -8,6 +8,8 @@ Imports VelmeMex.Documents
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.Localization
 Imports VelmeMex.Products
+Imports Document = VelmeMex.Documents.Document
+Imports Table = VelmeMex.Documents.Table
 
 Namespace Products.Reports
 	''' <summary>

@@ -206,7 +206,7 @@ Namespace Products.Sketches
                     ' Thread points run from P3 up to P4 and, at the other end, from P11 down to
                     ' P10. Each run follows the outline's own direction, so the polyline does not
                     ' fold back on itself.
-                    For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P3, P4, ThreadPitch2)
+                    For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P3, P4, ThreadPitch2)
                         part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                     Next
 
@@ -218,7 +218,7 @@ Namespace Products.Sketches
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P14, 0))
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P13, 0))
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P12, 0))
-                    For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P11, P10, ThreadPitch1)
+                    For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P11, P10, ThreadPitch1)
                         part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                     Next
                 Else
@@ -264,7 +264,7 @@ Namespace Products.Sketches
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P1, 0))
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P2, 0))
 
-                    For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P3, P4, ThreadPitch1)
+                    For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P3, P4, ThreadPitch1)
                         part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                     Next
 
@@ -281,7 +281,7 @@ Namespace Products.Sketches
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P14, 0))
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P13, 0))
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P12, 0))
-                    For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P11, P10, ThreadPitch1)
+                    For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P11, P10, ThreadPitch1)
                         part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                     Next
                 End If
@@ -488,12 +488,12 @@ Namespace Products.Sketches
                 Dim P12 = P11.PolarDown(L6)
                 Dim P13 = P12.PolarRight((L7 - L5) / 2)
                 Dim P14 = New Point(P13.X, P1.Y, 0, -1, -1)
-                For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P1, P2, ThreadPitch1)
+                For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P1, P2, ThreadPitch1)
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                 Next
                 part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P3, 0))
                 part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P4, 0))
-                For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P5, P6, ThreadPitch1)
+                For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P5, P6, ThreadPitch1)
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                 Next
                 part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P7, 0))
@@ -636,7 +636,7 @@ Namespace Products.Sketches
                 part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P2, 0))
                 ' Only Port 2's run is threaded in the body; Port 1's thread is on the second
                 ' piece below.
-                For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P3, P4, ThreadPitch2)
+                For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P3, P4, ThreadPitch2)
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                 Next
                 part.Vertexes.Add(New VelmeMex.Geometry.Vertex(P5, 0))
@@ -673,7 +673,7 @@ Namespace Products.Sketches
             If (lAssemblyView) Then
                 part = New Polyline(True, {P1, N2, N3, N4})
             Else
-                For Each Pv In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P1, N1, ThreadPitch1)
+                For Each Pv As VelmeMex.Geometry.Point In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P1, N1, ThreadPitch1)
                     part.Vertexes.Add(New VelmeMex.Geometry.Vertex(Pv, 0))
                 Next
                 part.Vertexes.Add(New VelmeMex.Geometry.Vertex(N2, 0))

@@ -26,7 +26,7 @@ Namespace Products.Sketches
             ' This equals H/3. The hub rises H/3 straight and then H/3 tapering, so its top is at
             ' 2H/3.
             Dim h1 As Double = 2 * H / 6
-            Dim P As New Point(-D / 2)
+            Dim P As New Point(-D / 2, 0)
             Dim P1 As Point = P.PolarLeft(t)
             Dim P2 As Point = P1.PolarUp(H / 3)
             ' Dividing by 1.732 (about the square root of 3) gives a taper of 60 degrees from
@@ -92,7 +92,7 @@ Namespace Products.Sketches
 
             ' The hub rises H/2 straight and then H/5 tapering, so its top is at 0.7H.
             Dim h1 As Double = H / 5
-            Dim P As New Point(-D / 2)
+            Dim P As New Point(-D / 2, 0)
             Dim P1 As Point = P.PolarLeft(t)
             Dim P2 As Point = P1.PolarUp(H / 2)
             ' Dividing by 0.577 (about 1 over the square root of 3) gives a taper of 30 degrees

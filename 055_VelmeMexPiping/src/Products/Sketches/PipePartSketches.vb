@@ -29,7 +29,7 @@ Namespace Products.Sketches
 			' redrawn.
 			If TypeOf Model Is ManifoldModel Then
 				' Three tubes are drawn only when the current application is Manifolds.
-				Dim threeTubes As Boolean = (Applications.Application.Current.Id = Applications.enumApplication.Manifolds)
+				Dim threeTubes As Boolean = (Applications.Application.Current.Id = VelmeMex.Applications.IDs.ManifoldPortSelection)
 				Dim oManifoldModel As ManifoldModel = DirectCast(Model, ManifoldModel)
 				oManifoldModel.GetModel3DFigures(vd.ActiveDocument, 801, RenderMode, 0, Elements.ManifoldNoOfHeaders.two, True, 18, threeTubes).ForEach(Sub(v As vdFigure) vd.ActiveDocument.Model.Entities.Add(v))
 			ElseIf TypeOf Model Is PipeModel Then

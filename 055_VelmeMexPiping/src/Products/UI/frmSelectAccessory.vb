@@ -11,6 +11,7 @@ Imports VelmeMex.Units
 Imports VelmeMex.Models
 Imports VelmeMex.WindowsForms
 Imports VelmeMex.Libraries
+Imports Categories = VelmeMex.Products.Categories
 
 Namespace Products.UI
 ''' <summary>

@@ -49,14 +49,14 @@ Public Class frmSelectAccessoryAssemblyList
         Text = _Controls.GetString("Title2")
 
         SetIcons()
-        _velmeMexLib = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, Libraries.LibraryType.VelmeMexLibrary, _Units)
-        _userLib = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, Libraries.LibraryType.UserLibrary, _Units)
+        _velmeMexLib = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.VelmeMexLibrary, _Units)
+        _userLib = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.UserLibrary, _Units)
         ' Runs after both libraries are loaded and before the tree is built. It fills Table,
         ' Description and Model on the user library's details so that InitializeRow can read
         ' Table.Image.
         ResolvePipeAccessoryAssemblyLists()
 
-        _xGrid = New WindowsForms.XGrid(GridAccessories, WindowsForms.Infragistics.Grids.GridMode.ListOnly, Application.Current.Language, _Controls.Translations, "Heating\frmElementAccessories", {"UNBOUND_Image", "Table", "Model", NameOf(ElementAccessories.DetailSizing), NameOf(ElementAccessories.InvertDirection), NameOf(ElementAccessories.RotationOnAxis)}, 1)
+        _xGrid = New WindowsForms.XGrid(GridAccessories, WindowsForms.Infragistics.Grids.GridMode.ListOnly, Application.Current.Language, _Controls.Translations, "Heating\frmElementAccessories", {"UNBOUND_Image", "Table", "Model", NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.DetailSizing), NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.InvertDirection), NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.RotationOnAxis)}, 1)
         _xGrid.SetInitiateGridMethod(New WindowsForms.XGrid.InitiateGridLayout(AddressOf InitializeDBGrids))
         _xGrid.AllowRowReorder = True
 
@@ -145,8 +145,8 @@ Public Class frmSelectAccessoryAssemblyList
                 list.ValueListItems.Add(True, _Controls.GetString("Inverted"))
             End If
             ' Keyed by NameOf so the value list and the column share one name.
-            If Not .ValueLists.Exists(NameOf(ElementAccessories.DetailSizing)) Then
-                Dim list = .ValueLists.Add(NameOf(ElementAccessories.DetailSizing))
+            If Not .ValueLists.Exists(NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.DetailSizing)) Then
+                Dim list = .ValueLists.Add(NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.DetailSizing))
                 list.ValueListItems.Add(Piping.Elements.Sizing.Auto, "Auto")
                 list.ValueListItems.Add(Piping.Elements.Sizing.ByUser, "ByUser")
             End If
@@ -164,19 +164,19 @@ Public Class frmSelectAccessoryAssemblyList
                             .CellMultiLine = Infragistics.Win.DefaultableBoolean.True
                         End With
                     End If
-                    With .Columns(NameOf(ElementAccessories.Model))
+                    With .Columns(NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.Model))
                         .CellAppearance.TextHAlign = Infragistics.Win.HAlign.Left
                     End With
-                    With .Columns(NameOf(ElementAccessories.DetailSizing))
+                    With .Columns(NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.DetailSizing))
                         .CellAppearance.TextHAlign = Infragistics.Win.HAlign.Left
-                        .ValueList = layout.ValueLists(NameOf(ElementAccessories.DetailSizing))
+                        .ValueList = layout.ValueLists(NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.DetailSizing))
                     End With
 
-                    With .Columns(NameOf(ElementAccessories.RotationOnAxis))
+                    With .Columns(NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.RotationOnAxis))
                         .CellAppearance.TextHAlign = Infragistics.Win.HAlign.Left
                         .ValueList = layout.ValueLists("Degrees")
                     End With
-                    With .Columns(NameOf(ElementAccessories.InvertDirection))
+                    With .Columns(NameOf(ElementAccessories.PipeAccessoryAssemblyListDetail.InvertDirection))
                         .CellAppearance.TextHAlign = Infragistics.Win.HAlign.Left
                         .ValueList = layout.ValueLists("Invert")
                     End With
@@ -207,9 +207,9 @@ Public Class frmSelectAccessoryAssemblyList
             ' A string tag, so this node never counts as an assembly list.
             node.Tag = "AssemblyRootNode"
             node.Expand()
-            velmeMexNode = node.Nodes.Add(String.Format("L:{0}", Libraries.LibraryType.VelmeMexLibrary), "VelmeMex Assembly lists", "Common\block_16.png", "Common\block_16.png")
+            velmeMexNode = node.Nodes.Add(String.Format("L:{0}", VelmeMex.Libraries.LibraryType.VelmeMexLibrary), "VelmeMex Assembly lists", "Common\block_16.png", "Common\block_16.png")
 
-            UserNode = node.Nodes.Add(String.Format("L:{0}", Libraries.LibraryType.UserLibrary), "My Assembly lists", "Common\block_16.png", "Common\block_16.png")
+            UserNode = node.Nodes.Add(String.Format("L:{0}", VelmeMex.Libraries.LibraryType.UserLibrary), "My Assembly lists", "Common\block_16.png", "Common\block_16.png")
             UserNode.Expand()
 
             For Each assemblyList In _userLib.AssemblyLists

@@ -51,10 +51,10 @@ Partial Public Class pnlManifoldPorts
     Private _toolsetTab As String = "TabLibProducts"
     Private _portType As PortTypes = PortTypes.Primary
     Public Event DataChanged(ByVal cmd As Undo.Command, ByVal sender As Object) Implements Undo.IDataChanger.DataChanged
-    Event DeleteRibbonGroupTools(GroupKey As String) Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
-    Event FocusRibbonTab(ByVal TabKey As String, activate As Boolean) Implements Toolsets.IHasToolSet.FocusRibbonTab
-    Event GetTool(key As String, ByRef Tool As Toolsets.Tool) Implements Toolsets.IHasToolSet.GetTool
-    Event UpdateVisualisedToolset(ToolKey As String, ByVal e As Toolsets.ToolStateChangedEventArgs) Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Event DeleteRibbonGroupTools As Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Event FocusRibbonTab As Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements Toolsets.IHasToolSet.FocusRibbonTab
+    Event GetTool As Toolsets.IHasToolSet.GetToolEventHandler Implements Toolsets.IHasToolSet.GetTool
+    Event UpdateVisualisedToolset As Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
     Public ReadOnly Property ResxFiles() As System.Collections.Generic.List(Of String) Implements ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Me.Name)
@@ -91,13 +91,13 @@ Partial Public Class pnlManifoldPorts
             Update()
         End Set
     End Property
-    Public ReadOnly Property Title As String Implements IPanelWithVdraw.Title
+    Public ReadOnly Property Title As String Implements IModelSpecificPanel.Title
         Get
             Return _title
         End Get
     End Property
 
-    Public ReadOnly Property Icon As String Implements IPanelWithVdraw.Icon
+    Public ReadOnly Property Icon As String Implements IModelSpecificPanel.Icon
         Get
             Dim s As String = ""
             ' Any port type other than these two yields an empty icon path.
@@ -111,7 +111,7 @@ Partial Public Class pnlManifoldPorts
         End Get
     End Property
 
-    Public ReadOnly Property HasNavigator() As Boolean Implements IPanelWithVdraw.HasNavigator
+    Public ReadOnly Property HasNavigator() As Boolean Implements IModelSpecificPanel.HasNavigator
         Get
             Return True
         End Get
@@ -229,13 +229,13 @@ Partial Public Class pnlManifoldPorts
 
     End Sub
 
-    Public Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As ToolStateChangedEventArgs) Implements Toolsets.IHasToolSet.UpdateMyToolset
 
         _pnlPortEditor.UpdateMyToolset(ToolKey, e)
 
     End Sub
 
-    Public Sub EndVDAction()
+    Public Sub EndVDAction() Implements IPanelWithVdraw.EndVDAction
 
         Try
             If VDPorts.ActiveDocument Is Nothing Then Exit Sub
@@ -289,7 +289,7 @@ Partial Public Class pnlManifoldPorts
 
     End Sub
 
-    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys)
+    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As System.Windows.Forms.Keys) Implements IReceivesActions.ProcessKeyStroke
 
     End Sub
 

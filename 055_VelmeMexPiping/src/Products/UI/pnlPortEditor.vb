@@ -21,10 +21,10 @@ Public Class pnlPortEditor
     Implements IDataChanger, VelmeMex.WindowsForms.ILocalizable, IHasToolSet, IReceivesActions
 
     Public Event DataChanged(newData As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
-    Public Event DeleteRibbonGroupTools(sender As Object, e As WindowsForms.Toolsets.DeleteRibbonGroupToolsEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
-    Public Event FocusRibbonTab(sender As Object, e As WindowsForms.Toolsets.FocusRibbonTabEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
-    Public Event GetTool(Sender As Object, e As WindowsForms.Toolsets.GetToolEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ByVal sender As Object, e As WindowsForms.Toolsets.UpdateVisualisedToolsetEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Public Event DeleteRibbonGroupTools As WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As WindowsForms.Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
+    Public Event GetTool As WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements WindowsForms.Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
 
     Private _title As String = ""
     Private _toolsetTab As String = "TabLibProducts"
@@ -259,7 +259,7 @@ Public Class pnlPortEditor
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements WindowsForms.Toolsets.IHasToolSet.UpdateMyToolset
     End Sub
 
     Public Sub UpdateControls()

@@ -259,7 +259,7 @@ Public Class pnlValveKVs
     End Property
 
 
-    Public Sub UpdateUnits(ByVal Units As Units)
+    Public Sub UpdateUnits(ByVal Units As Units) Implements VelmeMex.Products.UI.IModelSpecificPanel.UpdateUnits
         Me._units = Units
         Me.Localize(Applications.Application.Current.Language)
     End Sub
@@ -269,7 +269,7 @@ Public Class pnlValveKVs
     ''' This Update hides Control.Update for calls made through this class, so Me.Update() here
     ''' reloads controls and chart instead of repainting. It does nothing until a ValveKVs is set.
     ''' </summary>
-    Public Sub Update() Implements IPanelWithVdraw.UpdateEnvironment
+    Public Sub Update() Implements VelmeMex.Products.UI.IModelSpecificPanel.Update
 
         If Me._valveKVs Is Nothing Then Exit Sub
 
@@ -462,7 +462,7 @@ Public Class pnlValveKVs
             End If
 
 
-            Dim Polyline As New Charts.Polyline(Chart, New Geometry.Polyline(New Geometry.Point() {pMin, pMax}), False, KVTurns.Turns.ToString(), Color.Red, Constants.LineTypes.SolidLine, 0, Charts.Element.FillPatterns.None, Nothing, 255)
+            Dim Polyline As New Charts.Polyline(Chart, New Geometry.Polyline(New Geometry.Point() {pMin, pMax}), False, KVTurns.Turns.ToString(), Color.Red, Drawings.Constants.LineTypes.SolidLine, 0, Charts.Element.FillPatterns.None, Nothing, 255)
             Polyline.ShowLabelOnChart = True
 
             Chart.Elements.Add(Polyline)

@@ -337,7 +337,7 @@ Class BranchPipeHandler
         If Not TypeOf firstPoint.TopMostElement Is Manifold Then
             Return False
         End If
-        Return firstPoint.FlowDirection = Outlet
+        Return firstPoint.FlowDirection = Products.ModelConnection.Directions.Outlet
     End Function
 
     Private Function FirstPointOnHeater() As Boolean

@@ -15,6 +15,7 @@ Imports VectorDraw.Professional.vdFigures
 Imports VectorDraw.Professional.vdPrimaries
 Imports VectorDraw.Geometry
 Imports VectorDraw.Professional.Constants
+Imports Rectangle = VelmeMex.Geometry.Rectangle
 
 Namespace Tools.PipeToolHandlers
 Friend Class ByPassHandler
@@ -182,11 +183,11 @@ Friend Class ByPassHandler
                 If Not pt.TopMostElement Is Nothing Then
                     Dim dist As Double = byPassPipeLine.FromPoint.Distance2D(pt)
                     If pipeInVertView Then dist = Me.ConvertLengthFromByPassView(dist, originalLastSegment)
-                    Dim criticalVelmeMex As New Sketches.Distance(byPassPipeLine.FromPoint, pt, Me.pipeTool.document.ActiveLayOut.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True, "", dist)
+                    Dim criticalVelmeMex As New Architectural.Sketches.Distance(byPassPipeLine.FromPoint, pt, Me.pipeTool.document.ActiveLayOut.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True, "", dist)
                     figures.AddRange(criticalVelmeMex.GetSketch(Me.pipeTool.document))
                     dist = pt.Distance2D(byPassPipeLine.ToPoint)
                     If pipeInVertView Then dist = Me.ConvertLengthFromByPassView(dist, originalLastSegment)
-                    criticalVelmeMex = New Sketches.Distance(pt, byPassPipeLine.ToPoint, Me.pipeTool.document.ActiveLayOut.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True, "", dist)
+                    criticalVelmeMex = New Architectural.Sketches.Distance(pt, byPassPipeLine.ToPoint, Me.pipeTool.document.ActiveLayOut.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True, "", dist)
                     figures.AddRange(criticalVelmeMex.GetSketch(Me.pipeTool.document))
                 End If
             Else
@@ -195,7 +196,7 @@ Friend Class ByPassHandler
                     For Each plnSplit As Line In byPassPipeLine.Split(DirectCast(Me.pipeTool.Points(0), Point), DirectCast(pt, Point))
                         Dim dist As Double = plnSplit.FromPoint.Distance2D(plnSplit.ToPoint)
                         If pipeInVertView Then dist = Me.ConvertLengthFromByPassView(dist, originalLastSegment)
-                        Dim criticalVelmeMex As New Sketches.Distance(plnSplit.FromPoint, plnSplit.ToPoint, Me.pipeTool.document.ActiveLayOut.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True, "", dist)
+                        Dim criticalVelmeMex As New Architectural.Sketches.Distance(plnSplit.FromPoint, plnSplit.ToPoint, Me.pipeTool.document.ActiveLayOut.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True, "", dist)
                         figures.AddRange(criticalVelmeMex.GetSketch(Me.pipeTool.document))
                     Next
                 End If
@@ -215,18 +216,18 @@ Friend Class ByPassHandler
                     cVdLn.LineType = Me.pipeTool.document.LineTypes.FindName("DASHED")
                     cVdLn.LineTypeScale = 0.1
                     figures.Add(cVdLn)
-                    Dim crit1 As New Sketches.Distance(pl.FromPoint, pl.ToPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
+                    Dim crit1 As New Architectural.Sketches.Distance(pl.FromPoint, pl.ToPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
                     figures.AddRange(crit1.GetSketch(Me.pipeTool.document))
                     pl = New Line(Me.pipeTool.Points(1), cc2.RefPoint)
                     cVdLn = pl.ToVdline(Me.pipeTool.document, Color.Black)
                     cVdLn.LineType = Me.pipeTool.document.LineTypes.FindName("DASHED")
                     cVdLn.LineTypeScale = 0.1
                     figures.Add(cVdLn)
-                    crit1 = New Sketches.Distance(pl.ToPoint, pl.FromPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
+                    crit1 = New Architectural.Sketches.Distance(pl.ToPoint, pl.FromPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
                     figures.AddRange(crit1.GetSketch(Me.pipeTool.document))
                     pl = New Line(cc1.RefPoint, cc2.RefPoint)
                     figures.Add(pl.ToVdline(Me.pipeTool.document, Color.Black))
-                    crit1 = New Sketches.Distance(pl.FromPoint, pl.ToPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
+                    crit1 = New Architectural.Sketches.Distance(pl.FromPoint, pl.ToPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
                     figures.AddRange(crit1.GetSketch(Me.pipeTool.document))
                 End If
             End If
@@ -237,7 +238,7 @@ Friend Class ByPassHandler
             plVdl.LineTypeScale = 0.1
             figures.Add(plVdl)
             figures.AddRange(ActionDrawFigures.GetSnapToPointFigures(Me.pipeTool.document, DirectCast(pt, Point).TogPoint))
-            Dim criticalVelmeMex As New Sketches.Distance(criticalPipe.FromPoint, criticalPipe.ToPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
+            Dim criticalVelmeMex As New Architectural.Sketches.Distance(criticalPipe.FromPoint, criticalPipe.ToPoint, Me.pipeTool.PixelSize * 8.5, Me.pipeTool.Building.LengthUnitDescription, 3, 0.02, True, True)
             figures.AddRange(criticalVelmeMex.GetSketch(Me.pipeTool.document))
             If pt.SnappedToRuler Then
                 figures.AddRange(ActionDrawFigures.GetSnapToRulerFigures(Me.pipeTool.document, pt.TogPoint, pt.GetAngle(originalLastSegment.FromPoint)))

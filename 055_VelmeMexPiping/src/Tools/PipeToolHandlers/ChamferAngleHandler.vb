@@ -63,9 +63,9 @@ Friend Class ChamferAngleHandler
         '4. Add new Pipe:
         Dim newPipe As ConnectionPipe =
             pipeTool.CreateConnectionPipe(
-            ElementName:="P" & ind1,
-            Fluid:=supplyPipe.PipeFluid,
-            polyline:=New Polyline({pt.RefSupplyPoint, pt.RefReturnPoint}),
+            name:="P" & ind1,
+            flowDirection:=supplyPipe.PipeFluid,
+            pLine:=New Polyline({pt.RefSupplyPoint, pt.RefReturnPoint}),
             fromElement:=supplyPipe.ToElement, toElement:=newFit, floor:=supplyPipe.Floor)
         newPipe.Color = supplyPipe.Color
         newPipe.PipeRoute = supplyPipe.PipeRoute

@@ -68,7 +68,7 @@ Namespace Tools.PipeToolHandlers
         ''' them.
         ''' </summary>
         Private Sub BuildPipeRoutes()
-            If pipeTool.Domain = Products.Domain.Heating Then
+            If pipeTool.Domain = VelmeMex.Products.Domain.Heating Then
                 pipeRoutes = GetHeatingPipeRoutes()
             Else
                 pipeRoutes = GetPlumbingPipeRoutes()
@@ -120,13 +120,13 @@ Namespace Tools.PipeToolHandlers
         ''' </summary>
         Private Function GetPipeFluid(ByVal kind As PipeType) As Piping.Elements.PipeRunningFluid
             If kind = RiserColumnBuilder.PipeType.Red Then
-                If pipeTool.Domain = Products.Domain.Plumbing Then
+                If pipeTool.Domain = VelmeMex.Products.Domain.Plumbing Then
                     Return Elements.PipeRunningFluid.DomesticHotWater
                 Else
                     Return Elements.PipeRunningFluid.HeatingWaterSupply
                 End If
             Else
-                If pipeTool.Domain = Products.Domain.Plumbing Then
+                If pipeTool.Domain = VelmeMex.Products.Domain.Plumbing Then
                     Return Elements.PipeRunningFluid.DomesticColdWater
                 Else
                     Return Elements.PipeRunningFluid.HeatingWaterReturn
@@ -156,7 +156,7 @@ Namespace Tools.PipeToolHandlers
             Return New Elements.PipeFittingTouple(fittingBottom, fittingTop)
         End Function
         Private Function GetStopEndAccessory() As Products.PipeAccessoryModel
-            Dim library As Products.PipeAccessoriesLibrary = CType(Products.Manager.Instance.GetCachedLibrary(Products.Categories.PipeAccessories, Libraries.LibraryType.ModelsLibrary, pipeTool.Project.Units), Products.PipeAccessoriesLibrary)
+            Dim library As Products.PipeAccessoriesLibrary = CType(VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.ModelsLibrary, pipeTool.Project.Units), Products.PipeAccessoriesLibrary)
             Dim table = library.GetAccessories().FirstOrDefault(Function(item) pipeTool.PipingSystem.GetPipeFittingsFilter(PipingSystem.FittingTypes.StopEnd).Match(item))
             ' Returns the first model of the first table matching the system's stop-end filter, or
             ' Nothing when no table matches.
@@ -164,7 +164,7 @@ Namespace Tools.PipeToolHandlers
         End Function
 
         Private Function GetAirVentAccessory() As Products.PipeAccessoryModel
-            Dim library As Products.PipeAccessoriesLibrary = CType(Products.Manager.Instance.GetCachedLibrary(Products.Categories.PipeAccessories, Libraries.LibraryType.ModelsLibrary, pipeTool.Project.Units), Products.PipeAccessoriesLibrary)
+            Dim library As Products.PipeAccessoriesLibrary = CType(VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.ModelsLibrary, pipeTool.Project.Units), Products.PipeAccessoriesLibrary)
             Dim tables = library.FindAccessories(Products.PipeAccessoryTable.PrimaryFunction.AutomaticAirVentValve,
                                            Products.PipeAccessoryTable.ModeOfOperation.None,
                                            Products.PipeAccessoryTable.AccessoryMaterial.None,
@@ -204,14 +204,14 @@ Namespace Tools.PipeToolHandlers
         Private Function GetPipeFromPointZCooord(ByVal kind As PipeType) As Double
             ' In heating, the blue return pipe runs from the top down, while the red supply runs
             ' upward. In plumbing, both pipes run upward.
-            If pipeTool.Domain = Products.Domain.Heating And kind = PipeType.Blue Then
+            If pipeTool.Domain = VelmeMex.Products.Domain.Heating And kind = PipeType.Blue Then
                 Return GetTopZ()
             Else
                 Return pipeTool.CurrentElevation(True)
             End If
         End Function
         Private Function GetPipeToPointZCoord(ByVal kind As PipeType) As Double
-            If pipeTool.Domain = Products.Domain.Heating And kind = PipeType.Blue Then
+            If pipeTool.Domain = VelmeMex.Products.Domain.Heating And kind = PipeType.Blue Then
                 Return pipeTool.CurrentElevation(True)
             Else
                 Return GetTopZ()
@@ -225,7 +225,7 @@ Namespace Tools.PipeToolHandlers
             If kind = PipeType.Red Then
                 Return GetStopEndAccessory()
             Else
-                If pipeTool.Domain = Products.Domain.Heating Then
+                If pipeTool.Domain = VelmeMex.Products.Domain.Heating Then
                     Return GetAirVentAccessory()
                 Else
                     Return GetStopEndAccessory()
@@ -234,7 +234,7 @@ Namespace Tools.PipeToolHandlers
         End Function
         Private Function GetPipeOutletAccessory(ByVal kind As PipeType) As Products.PipeAccessoryModel
             If kind = PipeType.Red Then
-                If pipeTool.Domain = Products.Domain.Heating Then
+                If pipeTool.Domain = VelmeMex.Products.Domain.Heating Then
                     Return GetAirVentAccessory()
                 Else
                     Return GetStopEndAccessory()

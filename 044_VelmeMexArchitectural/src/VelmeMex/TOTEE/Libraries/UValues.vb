@@ -236,6 +236,7 @@ Namespace Global.VelmeMex.TOTEE.Libraries
             ds.Tables.Add(Lib_U_equiv_basement_floor)
             ds.Tables.Add(Lib_U_equiv_basement_wall)
             ds.Tables.Add(LibBuFactors_EN12831_TableD4)
+            ds.Tables.Add(LibOpeningParameters_TOTEE)
             Return ds
 
         End Function
@@ -337,6 +338,24 @@ Namespace Global.VelmeMex.TOTEE.Libraries
             Datatables.AddColumn(retVal, "col6", GetType(Single), 0, 1301, "    >> AneparkiMonosi_EpafiMeEdafos", "", Decimal.MinValue, Decimal.MaxValue, "", -1, Nothing, False, "")
 
             retVal.PrimaryKey = New DataColumn() {retVal.Columns("CategoryID"), retVal.Columns("GroupID"), retVal.Columns("ID")}
+            Return retVal
+        End Function
+
+        ''' <summary>
+        ''' The values an opening's parameters are picked from (glazing Ug, frame Uf, glazing g,
+        ''' glazing-frame ψ, surface absorptance α, roll box U, sheet resistance R), one row each:
+        ''' Parameter is the kind (frmSelectTOTEEParameter.WhatToSelect), Name the text shown.
+        ''' </summary>
+        Private Shared Function LibOpeningParameters_TOTEE() As DataTable
+
+            Dim retVal As New DataTable("LibOpeningParameters_TOTEE")
+            Datatables.AddColumn(retVal, "Parameter", GetType(Integer), 0, -1, "", "", Decimal.MinValue, Decimal.MaxValue, "", -1, Nothing, False, "")
+            Datatables.AddColumn(retVal, "ID", GetType(Integer), 0, -1, "", "", Decimal.MinValue, Decimal.MaxValue, "", -1, Nothing, False, "")
+            Datatables.AddColumn(retVal, "Name", GetType(String), "", -1, "", "", Decimal.MinValue, Decimal.MaxValue, "", -1, Nothing, False, "")
+            Datatables.AddColumn(retVal, "Name_English", GetType(String), "", -1, "", "", Decimal.MinValue, Decimal.MaxValue, "", -1, Nothing, False, "")
+            Datatables.AddColumn(retVal, "Value", GetType(Single), 0, -1, "", "", Decimal.MinValue, Decimal.MaxValue, "", -1, Nothing, False, "")
+
+            retVal.PrimaryKey = New DataColumn() {retVal.Columns("Parameter"), retVal.Columns("ID")}
             Return retVal
         End Function
 

@@ -205,9 +205,9 @@ Namespace Products.Sketches.Accessories
                 Dim Point4 = New Point(-Pipe1_OD / 2, 0, 0)
                 Dim Point5 = New Point(Pipe1_OD / 2, 0, 0)
                 Dim Polyline1 = New Polyline(Point0, Point2, Point3)
-                SketchesList.Add(Polyline1.ToVdPolyline(doc, Col:=myColor))
+                SketchesList.Add(Polyline1.ToVdPolyline(doc, PenColor:=myColor))
                 Dim Line1 = New Line(Point4, Point5)
-                SketchesList.Add(Line1.ToVdline(doc, Col:=myColor))
+                SketchesList.Add(Line1.ToVdline(doc, color:=myColor))
                 Point4 = Point4.PolarUp(Me.L1)
                 ' PolarUp only moves the mark up to L1. Z is set separately to carry it to the end
                 ' of the horizontal leg.
@@ -215,7 +215,7 @@ Namespace Products.Sketches.Accessories
                 Point5 = Point5.PolarUp(Me.L1)
                 Point5.Z = Me.L1
                 Line1 = New Line(Point4, Point5)
-                SketchesList.Add(Line1.ToVdline(doc, Col:=myColor))
+                SketchesList.Add(Line1.ToVdline(doc, color:=myColor))
             Else
                 'BODY
                 Select Case Me.AccessoryModel.Port1.DNViewUnits
@@ -399,9 +399,9 @@ Namespace Products.Sketches.Accessories
                 ' degrees, each L9 / 2 long. Together they span L9 in height and stand out L9 / 2
                 ' * cos 30, about 0.433 * L9, beyond the wall; L9 = 0.008 gives 0.0035. L1 - L11
                 ' must be at least L8 + L9 for the bead to stay above the base.
-                Dim P21 = P12.Polar(Angle.ToRadians(210), Me.L9 / 2)
+                Dim P21 = P12.Polar(Angle.DToR(210), Me.L9 / 2)
                 Dim P22 = P21.PolarDown(Me.L9 / 2)
-                Dim P31 = P22.Polar(Angle.ToRadians(-30), Me.L9 / 2)
+                Dim P31 = P22.Polar(Angle.DToR(-30), Me.L9 / 2)
                 Dim P32 = Point0.PolarLeft(Me.L10)
 
                 ' The points go up the inner edge, across the wall, then down the outer edge and
