@@ -86,6 +86,24 @@ Public Class Style
         Caption3 = Heading3
         Anchor = Heading3
         Table = TableHeader
+        ''' <summary>More names the heating reports use for the same styles.</summary>
+        Bookmark = Index
+        BookmarkHeading1 = Index
+        BookmarkSmallFont = Index
+        Chapter = Heading1
+        ChapterHeading2 = Heading2
+        Heading01 = Heading1
+        H2 = Heading2
+        H3 = Heading3
+        Header2 = Heading2
+        Header3 = Heading3
+        Heading_3 = Heading3
+        Title3 = Heading3
+        SubSectionTitle = Subtitle
+        Normal = Plain
+        Paragraph = Plain
+        TableHeading = TableHeader
+        TableTotal = TableCell
     End Enum
 
     Public Enum HorizontalAlignments
@@ -98,6 +116,14 @@ Public Class Style
         ''' </summary>
         Undefined = -1
         DoNotSet = -2
+        ''' <summary>Other names the reports use: Default leaves the style's alignment (Undefined), Inherit/NotSet/None set none.</summary>
+        [Default] = Undefined
+        Inherit = DoNotSet
+        NotSet = DoNotSet
+        None = DoNotSet
+        Centered = Center
+        Centre = Center
+        Justify = Justified
     End Enum
 
     Public Enum VerticalAlignments
@@ -106,6 +132,10 @@ Public Class Style
         Bottom
         ''' <summary>Centred on the cell's contents.</summary>
         CellContents = Middle
+        ''' <summary>Other names the reports use; Default is the cell's default, Top.</summary>
+        Center = Middle
+        Centered = Middle
+        [Default] = Top
     End Enum
 
     Public ReadOnly Property Name() As String

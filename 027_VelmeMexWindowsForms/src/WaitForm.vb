@@ -93,6 +93,8 @@ Public Class WaitForm
         Sxediastirio
         Database
         GlobeCable
+        ''' <summary>Adding an item to a list (shown with the settings image).</summary>
+        AddParameterToList = Config
     End Enum
 
     ''' <summary>

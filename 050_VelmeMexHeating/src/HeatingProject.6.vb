@@ -45,7 +45,7 @@ Partial Public Class HeatingProject
     End Function
 
     Public Sub UpdateAllAccessoriesFromLibrary()
-        Dim [Lib] As PipeAccessoriesLibrary = Products.Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.NonCorporate, Units)
+        Dim [Lib] As PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.NonCorporate, Units)
         'Fix the LibrariesManager collections
         Dim PairsToReplace As New List(Of Tuple(Of PipeAccessoryTable, PipeAccessoryTable))()
         For Each t In PipeAccessories

@@ -531,9 +531,9 @@ Public Class HydronicTree
 		' Routes belonging to a heat-generator tree are reversed.
 		Return ElementConnectedToHeatGenerator(element)
 	End Function
-	Public Overrides ReadOnly Property Domain As Products.Domain
+	Public Overrides ReadOnly Property Domain As VelmeMex.Products.Domain
 		Get
-			Return Products.Domain.DomainHeating
+			Return VelmeMex.Products.Domain.DomainHeating
 		End Get
 	End Property
 #End Region

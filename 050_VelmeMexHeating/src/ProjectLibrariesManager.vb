@@ -23,7 +23,7 @@ Public Class ProjectLibrariesManager
     ''' With no list passed, a new one is created and the changes always run here; with a caller's
     ''' list, they are only appended unless ExecuteChanges is True.
     ''' </summary>
-    Public Overrides Sub ApplyResetProductTableChanges(oldTable As Products.ModelTable, newTable As Products.ModelTable,
+    Public Overrides Sub ApplyResetProductTableChanges(oldTable As VelmeMex.Products.ModelTable, newTable As VelmeMex.Products.ModelTable,
                                                        Optional ByRef changes As List(Of Undo.UndoableChange) = Nothing, Optional ExecuteChanges As Boolean = False)
         ' Because changes is ByRef, a caller that passes Nothing gets back the list that was built
         ' and run.
@@ -36,11 +36,11 @@ Public Class ProjectLibrariesManager
             ' element can end up on the new table keeping its old model.
             changes.Add(New Undo.UndoableChange(c, "ProductTable", newTable, c.ProductTable, Nothing, ""))
             If Not c.ProductModel Is Nothing Then
-                Dim oldModel As Products.Model = c.ProductModel
+                Dim oldModel As VelmeMex.Products.Model = c.ProductModel
                 ' Matches by guid first, or else by name ignoring case, so a model renamed only in
                 ' case still maps. Example: "Valve A" matches "VALVE A".
-                Dim m As Products.Model = newTable.Models.GetItem(New ExtendedList(Of Products.Model).CompareItemWithValue(
-                                                                    Function(item As Products.Model) item.guid.Equals(oldModel.guid) OrElse
+                Dim m As VelmeMex.Products.Model = newTable.Models.GetItem(New ExtendedList(Of VelmeMex.Products.Model).CompareItemWithValue(
+                                                                    Function(item As VelmeMex.Products.Model) item.guid.Equals(oldModel.guid) OrElse
                                                                         item.Name.ToLowerInvariant = oldModel.Name.ToLowerInvariant))
                 If Not m Is Nothing Then
                     changes.Add(New Undo.UndoableChange(c, "ProductModel", m, oldModel, Nothing, ""))

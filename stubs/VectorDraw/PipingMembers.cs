@@ -63,10 +63,11 @@ namespace VectorDraw.Professional.vdObjects
 {
     public partial class vdDocument
     {
-        /// <summary>World to view of the active layout.</summary>
+        /// <summary>World to view of the active layout (setting it moves that layout's view).</summary>
         public Matrix World2ViewMatrix
         {
             get { return ActiveLayOut?.World2ViewMatrix ?? new Matrix(); }
+            set { if (ActiveLayOut != null) ActiveLayOut.World2ViewMatrix = value; }
         }
     }
 }

@@ -565,8 +565,8 @@ Namespace Elements
 		''' The incomer's symbols are added as they are, and busbar element symbols are added only
 		''' if not already present.
 		''' </summary>
-		Public Function GetSinglelineSymbols() As List(Of Symbol)
-			Dim symbols As New List(Of Symbol)
+		Public Function GetSinglelineSymbols() As List(Of Libraries.Symbol)
+			Dim symbols As New List(Of Libraries.Symbol)
 			symbols.AddRange(IncomerCircuit.GetSinglelineSymbols())
 			For Each element As BusbarElement In MainBusbar.GetBusBarElementsRecursive
 				For Each sym As Symbol In element.GetSinglelineSymbols()

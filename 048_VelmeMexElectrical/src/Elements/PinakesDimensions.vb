@@ -7,7 +7,6 @@ Namespace Elements
         mm150 = 1
         ''' <summary>The normal distance between rows, 125 mm.</summary>
         NormalDistance = mm125
-1
     End Enum
 
     Public Enum PinakesDimensionsConstructionIndex

@@ -354,7 +354,7 @@ Partial Public Class ElectricalTools
     ''' </summary>
     ''' <param name="e">The element in question</param>
     ''' <returns>True if the element belongs to the electrical module</returns>
-    Public Function IsExtraTool(ByVal e As Architectural.Elements.Element) As Boolean
+    Public Function IsExtraTool(ByVal e As Architectural.Elements.Element) As Boolean Implements VelmeMex.Architectural.Tools.IEditingTools.IsExtraTool
 
         If TypeOf e Is Elements.eSymbol Then Return True
         If TypeOf e Is Elements.CableLine Then Return True
@@ -367,7 +367,7 @@ Partial Public Class ElectricalTools
 
     End Function
 
-    Public Function FormAttributeValues() As Dictionary(Of String, String)
+    Public Function FormAttributeValues() As Dictionary(Of String, String) Implements VelmeMex.Architectural.Tools.IEditingTools.FormAttributeValues
         ' Shorthand that uses the current project, passing Nothing and False for the remaining
         ' arguments.
         Return FormAttributeValues(_project, Nothing, False)

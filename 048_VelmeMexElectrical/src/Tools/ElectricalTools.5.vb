@@ -31,7 +31,7 @@ Partial Public Class ElectricalTools
     ''' Geometry is brought up to date before the sketch is built, except for eSymbol, where
     ''' UpdateGeometry runs after its sketch is built.
     ''' </summary>
-    Public Function GetSketch(d As vdDocument, l As Element, Selected As Boolean, forFloor As Floor, Optional SketchType As Sketcher2D.SketchType = 1) As Sketch Implements IEditingTools.GetSketch
+    Public Function GetSketch(d As vdDocument, l As Architectural.Elements.Element, Selected As Boolean, forFloor As Floor, Optional SketchType As Sketcher2D.SketchType = 1) As Sketch Implements IEditingTools.GetSketch
         If TypeOf l Is Electrical.Elements.eSymbol Then
             Dim symbolSketch As Sketch = Sketches.Sketcher.GetSymbolSketch(d, TryCast(l, Electrical.Elements.eSymbol), Selected, _project.Building.LengthUnit, SketchType)
             l.UpdateGeometry()
@@ -68,7 +68,7 @@ Partial Public Class ElectricalTools
     ''' <summary>
     ''' Only eSymbol gets a 3D sketch; every other type falls through to Nothing.
     ''' </summary>
-    Public Function GetSketch3D(d As vdDocument, l As Element, Selected As Boolean) As Sketch Implements IEditingTools.GetSketch3D
+    Public Function GetSketch3D(d As vdDocument, l As Architectural.Elements.Element, Selected As Boolean) As Sketch Implements IEditingTools.GetSketch3D
 
         If TypeOf l Is Electrical.Elements.eSymbol Then
             Return Sketches.Sketcher.GetSymbol3DSketch(d, TryCast(l, Electrical.Elements.eSymbol), Selected, _project.Building.LengthUnit, _project.Building.ViewSettings.CylinderResolution)
@@ -86,7 +86,7 @@ Partial Public Class ElectricalTools
     ''' <summary>
     ''' Picks the drag preview for the element type and returns Nothing for types without one.
     ''' </summary>
-    Public Function GetPreview(vd As vdControls.vdFramedControl, MouseDownPoint As Architectural.Elements.aPoint, CurrentPoint As Architectural.Elements.aPoint, e As Element) As List(Of vdPrimaries.vdFigure) Implements IEditingTools.GetPreview
+    Public Function GetPreview(vd As vdControls.vdFramedControl, MouseDownPoint As Architectural.Elements.aPoint, CurrentPoint As Architectural.Elements.aPoint, e As Architectural.Elements.Element) As List(Of vdPrimaries.vdFigure) Implements IEditingTools.GetPreview
         If TypeOf e Is Electrical.Elements.CableLine Then
             ' Converts the pixel threshold to drawing units so the snap distance stays the same on
             ' screen at any zoom. Example: 10 px at a PixelSize of 0.05 is 0.5 units.

@@ -35,7 +35,7 @@ Namespace Tools
     Partial Public Class ElectricalTools
         Implements VelmeMex.Architectural.Tools.IEditingTools
 
-        Public Sub UpdateProjectTree()
+        Public Sub UpdateProjectTree() Implements VelmeMex.Architectural.Tools.IEditingTools.UpdateProjectTree
             ' Suspends tree redraw while all nodes are rebuilt. This is paired with EndUpdate at
             ' the end.
             ProjectTree.BeginUpdate()

@@ -6,6 +6,7 @@ Imports VelmeMex.Electrical.Libraries
 Imports VelmeMex.Undo
 Imports VelmeMex.WindowsForms.Toolsets
 Imports VectorDraw.Geometry
+Imports VectorDraw.Actions
 Imports VectorDraw.Professional.Actions
 Imports VectorDraw.Professional.Constants
 Imports VectorDraw.Professional.vdFigures
@@ -33,7 +34,7 @@ Namespace Tools
         Private _ChangeByCode As Boolean
 
         ''' <summary>The library symbol placed by the next click.</summary>
-        Private _SelectedSymbol As Symbol
+        Private _SelectedSymbol As Libraries.Symbol
         Private _Scale As Double = 1
         Private _Rotation As Double = 0
         Private _Color As Color = Color.Black
@@ -72,10 +73,10 @@ Namespace Tools
         End Property
 
         ''' <summary>The library symbols of the tool's group, in library order.</summary>
-        Private ReadOnly Property GroupSymbols As List(Of Symbol)
+        Private ReadOnly Property GroupSymbols As List(Of Libraries.Symbol)
             Get
                 Dim cat = Category
-                If Not cat.HasValue Then Return New List(Of Symbol)
+                If Not cat.HasValue Then Return New List(Of Libraries.Symbol)
                 Return Symbols.SharedLib.SymbolGroups.Where(Function(g) g.Type = cat.Value).SelectMany(Function(g) g.Symbols).ToList
             End Get
         End Property
@@ -134,7 +135,7 @@ Namespace Tools
             Dim value = _Toolset.GetToolValue(toolkey, e)
             Select Case toolkey.ToLowerInvariant
                 Case "selectedsymbol"
-                    Dim s = TryCast(If(TypeOf value Is ComboboxItem, DirectCast(value, ComboboxItem).Value, value), Symbol)
+                    Dim s = TryCast(If(TypeOf value Is ComboboxItem, DirectCast(value, ComboboxItem).Value, value), Libraries.Symbol)
                     If s IsNot Nothing Then _SelectedSymbol = s
                 Case "symbolpinakas"
                     _Pinakas = TryCast(If(TypeOf value Is ComboboxItem, DirectCast(value, ComboboxItem).Value, value), Pinakas)
@@ -159,7 +160,7 @@ Namespace Tools
             Dim key = toolKey.ToLowerInvariant
             Select Case True
                 Case key = "selectedsymbol"
-                    Dim s = TryCast(value, Symbol)
+                    Dim s = TryCast(value, Libraries.Symbol)
                     If s IsNot Nothing AndAlso s IsNot symbol.LibSymbol Then changes.Add(New UndoableChange(symbol, NameOf(symbol.LibSymbol), s, symbol.LibSymbol))
                 Case key.EndsWith("pinakas")
                     ' The board was set on the symbol when the combo changed; the change records it
@@ -220,7 +221,7 @@ Namespace Tools
         Public Sub Action(cmd As String, arg As Object) Implements Architectural.Tools.ITool.Action
             Select Case cmd.ToLowerInvariant
                 Case "selectedsymbol"
-                    Dim s = TryCast(arg, Symbol)
+                    Dim s = TryCast(arg, Libraries.Symbol)
                     If s IsNot Nothing Then _SelectedSymbol = s
             End Select
         End Sub
@@ -326,7 +327,7 @@ Namespace Tools
         ''' point, BlockY high, 0.2 units where the library gives none) scaled and turned about
         ''' the insertion point.
         ''' </summary>
-        Private Shared Function Outline(doc As VectorDraw.Professional.vdObjects.vdDocument, at As VelmeMex.Geometry.Point, s As Symbol, scale As Double, rotationDeg As Double, color As Color) As List(Of vdFigure)
+        Private Shared Function Outline(doc As VectorDraw.Professional.vdObjects.vdDocument, at As VelmeMex.Geometry.Point, s As Libraries.Symbol, scale As Double, rotationDeg As Double, color As Color) As List(Of vdFigure)
             Dim lx = If(s.BlockLX > 0, s.BlockLX, 0.1), rx = If(s.BlockRX > 0, s.BlockRX, 0.1), h = If(s.BlockY > 0, s.BlockY, 0.2)
             Dim a = rotationDeg * System.Math.PI / 180
             Dim corners = {New Double() {-lx, -h / 2}, New Double() {rx, -h / 2}, New Double() {rx, h / 2}, New Double() {-lx, h / 2}}

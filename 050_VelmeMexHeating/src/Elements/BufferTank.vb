@@ -1125,7 +1125,7 @@ Public Class BufferTank
     ''' <summary>
     ''' The tank's own reference comes first, followed by the references of every accessory list.
     ''' </summary>
-    Public Function GetProductReferences() As IList(Of Products.IProductReference) Implements Products.IHasProductReferences.GetProductReferences
+    Public Function GetProductReferences() As IList(Of VelmeMex.Products.IProductReference) Implements VelmeMex.Products.IHasProductReferences.GetProductReferences
         Dim res As New List(Of IProductReference)
         res.Add(New ProductReference(Me, _ModelTable, _Model))
 

@@ -19,7 +19,7 @@ Imports System.Math
 
 Namespace Libraries
     Public Class FloorHeatingSystem
-        Implements Products.IHasProductReferences, DataTypes.ISerializable
+        Implements VelmeMex.Products.IHasProductReferences, DataTypes.ISerializable
         ''' <summary>
         ''' Each instance starts with a fresh guid, which the serializer may overwrite through the
         ''' property.
@@ -875,11 +875,11 @@ Namespace Libraries
                 End If
             End Set
         End Property
-        Public Function GetProductReferences() As System.Collections.Generic.IList(Of Products.IProductReference) Implements Products.IHasProductReferences.GetProductReferences
-            Dim references = New List(Of Products.IProductReference)
+        Public Function GetProductReferences() As System.Collections.Generic.IList(Of VelmeMex.Products.IProductReference) Implements VelmeMex.Products.IHasProductReferences.GetProductReferences
+            Dim references = New List(Of VelmeMex.Products.IProductReference)
             ' The reference holds the _TubeModel slot itself, not the model it currently points
             ' to.
-            references.Add(New Products.ProductReference(Me, Nothing, _TubeModel))
+            references.Add(New VelmeMex.Products.ProductReference(Me, Nothing, _TubeModel))
             Return references
         End Function
         Private _TubeModelGuid As New TString("", True)

@@ -89,7 +89,7 @@ Namespace Libraries
 					' When no model is set, the first model of the first table in the factory
 					' tubes library is returned. It is not stored, so a later Initialize or set
 					' still decides.
-					Return Products.Manager.Instance.GetCachedLibrary(Products.Categories.Tubes, LibraryType.VelmeMexFactory, Units).Tables.Item(0).Models.Item(0)
+					Return VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.Tubes, LibraryType.VelmeMexFactory, Units).Tables.Item(0).Models.Item(0)
 				Else
 					Return _DefaultTubeModel
 				End If
@@ -142,8 +142,8 @@ Namespace Libraries
 
 		Public Sub Initialize() Implements VelmeMex.DataTypes.INeedsInitialization.Initialize
 			Dim TubeModel As Piping.Products.PipeModel = Nothing
-			Dim tubeslib As Products.ProductsLibrary = Products.Manager.Instance.GetCachedLibrary(Products.Categories.Tubes, LibraryType.VelmeMexFactory, Units)
-			Dim tubeslibUser As Products.ProductsLibrary = Products.Manager.Instance.GetCachedLibrary(Products.Categories.Tubes, LibraryType.UserDefined, Units)
+			Dim tubeslib As VelmeMex.Products.ProductsLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.Tubes, LibraryType.VelmeMexFactory, Units)
+			Dim tubeslibUser As VelmeMex.Products.ProductsLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.Tubes, LibraryType.UserDefined, Units)
 			' The factory tubes library is searched before the user one, and the same order
 			' applies to each system below.
 			TubeModel = CType(tubeslib.GetModel(_DefaultTubeModelGuid.Value), Piping.Products.PipeModel)
@@ -216,7 +216,7 @@ Namespace Libraries
 
 #Region " Import "
 		Public Sub ImportFromDataSet(ByVal ds As System.Data.DataSet)
-			Dim TablesLib As Products.ProductsLibrary = Products.Manager.Instance.GetCachedLibrary(Products.Categories.Tubes, LibraryType.VelmeMexFactory, Me.Units)
+			Dim TablesLib As VelmeMex.Products.ProductsLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.Tubes, LibraryType.VelmeMexFactory, Me.Units)
 			For Each dr As DataRowView In ds.Tables("LibFloorHeatingSystemsCategories").DefaultView
 				Dim cat As New Models.Category()
 				cat.ID = CInt(dr("ID"))
@@ -232,10 +232,10 @@ Namespace Libraries
 					hS.Category = cat
 					' Only the factory tubes library is searched. An unknown table ID leaves
 					' TubeModel unset.
-					Dim tubeModTable As Products.ModelTable = TablesLib.GetTable(tub("TubesTableID"))
+					Dim tubeModTable As VelmeMex.Products.ModelTable = TablesLib.GetTable(tub("TubesTableID"))
 					If tubeModTable IsNot Nothing Then
 						Dim modelID As Integer = CInt(tub("TubesModelID"))
-						hS.TubeModel = tubeModTable.Models.GetItem(Function(it As Products.Model) it.ID = modelID)
+						hS.TubeModel = tubeModTable.Models.GetItem(Function(it As VelmeMex.Products.Model) it.ID = modelID)
 					End If
 					Systems.Add(hS)
 				Next

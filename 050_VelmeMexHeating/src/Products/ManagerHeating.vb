@@ -86,20 +86,20 @@ Namespace Products
 		''' <summary>
 		''' Επιστρέφει τα products που αντιστοιχούν σε ένα HeatingCategoryGroup
 		''' </summary>
-		Public Shared ReadOnly Property ProductCategoriesGroups As Dictionary(Of HeatingCategoryGroup, List(Of Products.Categories))
+		Public Shared ReadOnly Property ProductCategoriesGroups As Dictionary(Of HeatingCategoryGroup, List(Of VelmeMex.Products.Categories))
 			Get
 				' This map holds every group whatever the licence; HeatingCategoriesGroups decides
 				' which groups are offered. AirDiffuser appears under both Air_Diffusers and
 				' DuctedAirConditioners.
-				Dim groups = New Dictionary(Of HeatingCategoryGroup, List(Of Products.Categories)) From {
-					{HeatingCategoryGroup.RadiatorsAndEnergy, New List(Of Products.Categories) From {Products.Categories.Radiator, Products.Categories.FCU, Products.Categories.DHWBoiler}},
-					{HeatingCategoryGroup.BoilersHeatpumps, New List(Of Products.Categories) From {Products.Categories.heat_pump_pool, Products.Categories.Boiler, Products.Categories.Gas_Boiler}},
-					{HeatingCategoryGroup.SplitSystems, New List(Of Products.Categories) From {Products.Categories.DX_Air_Conditioner_Split_System, Products.Categories.DX_Air_Conditioner_Out_Door_Units, Products.Categories.DX_Air_Conditioner_In_Door_Units}},
-					{HeatingCategoryGroup.HydraulicEquipments, New List(Of Products.Categories) From {Products.Categories.Expansion_tank, Products.Categories.well_pump, Products.Categories.BufferTank, Products.Categories.Manifold, Products.Categories.Shunt_Manifold}},
-					{HeatingCategoryGroup.AirSystems, New List(Of Products.Categories) From {Products.Categories.Collector, Products.Categories.PERT_Pipe, Products.Categories.PVC_Pipe}},
-					{HeatingCategoryGroup.Air_Diffusers, New List(Of Products.Categories) From {Products.Categories.measurement_grp_Polyethylene_pipe, Products.Categories.AirDiffuser}},
-					{HeatingCategoryGroup.DuctedAirConditioners, New List(Of Products.Categories) From {Products.Categories.diffuser_model_wfp_filter, Products.Categories.AirDiffuser, Products.Categories.HRV}},
-					{HeatingCategoryGroup.Radiant_Systems, New List(Of Products.Categories) From {Products.Categories.UFHPlate}}
+				Dim groups = New Dictionary(Of HeatingCategoryGroup, List(Of VelmeMex.Products.Categories)) From {
+					{HeatingCategoryGroup.RadiatorsAndEnergy, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Radiator, VelmeMex.Products.Categories.FCU, VelmeMex.Products.Categories.DHWBoiler}},
+					{HeatingCategoryGroup.BoilersHeatpumps, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.heat_pump_pool, VelmeMex.Products.Categories.Boiler, VelmeMex.Products.Categories.Gas_Boiler}},
+					{HeatingCategoryGroup.SplitSystems, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.DX_Air_Conditioner_Split_System, VelmeMex.Products.Categories.DX_Air_Conditioner_Out_Door_Units, VelmeMex.Products.Categories.DX_Air_Conditioner_In_Door_Units}},
+					{HeatingCategoryGroup.HydraulicEquipments, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Expansion_tank, VelmeMex.Products.Categories.well_pump, VelmeMex.Products.Categories.BufferTank, VelmeMex.Products.Categories.Manifold, VelmeMex.Products.Categories.Shunt_Manifold}},
+					{HeatingCategoryGroup.AirSystems, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Collector, VelmeMex.Products.Categories.PERT_Pipe, VelmeMex.Products.Categories.PVC_Pipe}},
+					{HeatingCategoryGroup.Air_Diffusers, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.measurement_grp_Polyethylene_pipe, VelmeMex.Products.Categories.AirDiffuser}},
+					{HeatingCategoryGroup.DuctedAirConditioners, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.diffuser_model_wfp_filter, VelmeMex.Products.Categories.AirDiffuser, VelmeMex.Products.Categories.HRV}},
+					{HeatingCategoryGroup.Radiant_Systems, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.UFHPlate}}
 				}
 
 				Return groups
@@ -110,7 +110,7 @@ Namespace Products
 		''' <summary>
 		''' Επιστρέφει τα products που αντιστοιχούν σε ένα HeatingCategoryGroup
 		''' </summary>
-		Public Shared ReadOnly Property ProductCategoriesPerGroup(group As HeatingCategoryGroup) As List(Of Products.Categories)
+		Public Shared ReadOnly Property ProductCategoriesPerGroup(group As HeatingCategoryGroup) As List(Of VelmeMex.Products.Categories)
 			Get
 				' Builds the whole map again and returns the list for one group. A group absent
 				' from the map throws KeyNotFoundException.
@@ -125,12 +125,12 @@ Namespace Products
 			MyBase.New(Language)
 		End Sub
 
-		Public Overrides ReadOnly Property ProductCategories As List(Of Products.Categories)
+		Public Overrides ReadOnly Property ProductCategories As List(Of VelmeMex.Products.Categories)
 			Get
 
 				' Unlike the group map, this list is filtered by licence on every read. Burner is
 				' listed here although no group in ProductCategoriesGroups contains it.
-				Dim cat As New List(Of Products.Categories) From {
+				Dim cat As New List(Of VelmeMex.Products.Categories) From {
 					Categories.Radiator, Categories.FCU, Categories.Boiler, Categories.Burner,
 					Categories.Expansion_tank, Categories.well_pump, Categories.PERT_Pipe, Categories.PVC_Pipe,
 					Categories.Collector, Categories.Manifold, Categories.Shunt_Manifold, Categories.DHWBoiler,
@@ -167,11 +167,11 @@ Namespace Products
 		''' Only Radiator libraries receive the library type. The other branches open from Path and
 		''' units alone.
 		''' </summary>
-		Public Overrides Function OpenLibraryInstance(category As Products.Categories, type As LibraryType, units As Units, Path As String) As ProductsLibrary
+		Public Overrides Function OpenLibraryInstance(category As VelmeMex.Products.Categories, type As LibraryType, units As Units, Path As String) As ProductsLibrary
 
 			Select Case category
 
-				Case Products.Categories.Radiator
+				Case VelmeMex.Products.Categories.Radiator
 					Return New RadiatorsLibrary(type, units, Path)
 
 				Case Else
@@ -187,46 +187,46 @@ Namespace Products
 
 		End Function
 
-		Public Overrides Function GetModelTableCategory(table As ModelTable) As Products.Categories
+		Public Overrides Function GetModelTableCategory(table As ModelTable) As VelmeMex.Products.Categories
 			' Select Case True runs only the first matching case, and TypeOf also matches
 			' subclasses. If one listed table type derives from another, the earlier case decides.
 			Select Case True
 				Case TypeOf table Is AirDiffuserTable
 					Return Categories.AirDiffuser
 				Case TypeOf table Is BurnerTable
-					Return Products.Categories.Burner
+					Return VelmeMex.Products.Categories.Burner
 				Case TypeOf table Is BufferTankTable
-					Return Products.Categories.BufferTank
+					Return VelmeMex.Products.Categories.BufferTank
 				Case TypeOf table Is DHWBoilerTable
-					Return Products.Categories.DHWBoiler
+					Return VelmeMex.Products.Categories.DHWBoiler
 				Case TypeOf table Is DXAirConditionerSplitSystemTable
-					Return Products.Categories.DX_Air_Conditioner_Split_System
+					Return VelmeMex.Products.Categories.DX_Air_Conditioner_Split_System
 				Case TypeOf table Is DXAirConditionerOutDoorUnitTable
-					Return Products.Categories.DX_Air_Conditioner_Out_Door_Units
+					Return VelmeMex.Products.Categories.DX_Air_Conditioner_Out_Door_Units
 				Case TypeOf table Is DXAirConditionerInDoorUnitTable
-					Return Products.Categories.DX_Air_Conditioner_In_Door_Units
+					Return VelmeMex.Products.Categories.DX_Air_Conditioner_In_Door_Units
 				Case TypeOf table Is ExpansionTankTable
-					Return Products.Categories.Expansion_tank
+					Return VelmeMex.Products.Categories.Expansion_tank
 				Case TypeOf table Is FCUTable
-					Return Products.Categories.FCU
+					Return VelmeMex.Products.Categories.FCU
 				Case TypeOf table Is HeatBoilerTable
-					Return Products.Categories.Boiler
+					Return VelmeMex.Products.Categories.Boiler
 				Case TypeOf table Is HRVTable
-					Return Products.Categories.HRV
+					Return VelmeMex.Products.Categories.HRV
 				Case TypeOf table Is GasBoilerTable
-					Return Products.Categories.Gas_Boiler
+					Return VelmeMex.Products.Categories.Gas_Boiler
 				Case TypeOf table Is HeatPumpTable
-					Return Products.Categories.heat_pump_pool
+					Return VelmeMex.Products.Categories.heat_pump_pool
 				Case TypeOf table Is ManifoldTable
 					' All manifold kinds share one table class, so the category comes from the
 					' table's ManifoldType. A kind missing from this map throws
 					' KeyNotFoundException.
-					Dim dict As New Dictionary(Of TypeOfManifold, Products.Categories) _
+					Dim dict As New Dictionary(Of TypeOfManifold, VelmeMex.Products.Categories) _
 					From {
-						{TypeOfManifold.Collector, Products.Categories.Collector},
-						{TypeOfManifold.Manifold, Products.Categories.Manifold},
-						{TypeOfManifold.Small_Diameter_Collector, Products.Categories.Small_Diameter_Collector},
-						{TypeOfManifold.Shunt_Manifold, Products.Categories.Shunt_Manifold}
+						{TypeOfManifold.Collector, VelmeMex.Products.Categories.Collector},
+						{TypeOfManifold.Manifold, VelmeMex.Products.Categories.Manifold},
+						{TypeOfManifold.Small_Diameter_Collector, VelmeMex.Products.Categories.Small_Diameter_Collector},
+						{TypeOfManifold.Shunt_Manifold, VelmeMex.Products.Categories.Shunt_Manifold}
 					}
 					Return dict(DirectCast(table, ManifoldTable).ManifoldType)
 				Case TypeOf table Is PumpTable
@@ -235,28 +235,28 @@ Namespace Products
 					' through to the final Return Nothing.
 					Select Case t
 						Case PumpTable.Types.Well_Pump
-							Return Products.Categories.well_pump
+							Return VelmeMex.Products.Categories.well_pump
 						Case PumpTable.Types.Heating_Cooling_Pump
-							Return Products.Categories.heating_cooling_pump
+							Return VelmeMex.Products.Categories.heating_cooling_pump
 						Case PumpTable.Types.Pool_Pump
-							Return Products.Categories.pool_pump
+							Return VelmeMex.Products.Categories.pool_pump
 					End Select
 				Case TypeOf table Is RadiatorTable
-					Return Products.Categories.Radiator
+					Return VelmeMex.Products.Categories.Radiator
 				Case TypeOf table Is PipeTable
 					' All pipe kinds share one table class, so the category comes from the table's
 					' tube type. A type missing from this map throws KeyNotFoundException.
-					Dim dict As New Dictionary(Of PipeTable.TubeType, Products.Categories) From {
-						{PipeTable.TubeType.PVC, Products.Categories.PVC_Pipe},
-						{PipeTable.TubeType.PERT, Products.Categories.PERT_Pipe},
-						{PipeTable.TubeType.PP_R, Products.Categories.PP_R_Pipe},
-						{PipeTable.TubeType.Polyethylene_Pipe, Products.Categories.measurement_grp_Polyethylene_pipe},
-						{PipeTable.TubeType.DuctAircondMeasurement, Products.Categories.diffuser_model_wsp_filter},
-						{PipeTable.TubeType.GridDiffusersMeasurement, Products.Categories.diffuser_model_wfp_filter}
+					Dim dict As New Dictionary(Of PipeTable.TubeType, VelmeMex.Products.Categories) From {
+						{PipeTable.TubeType.PVC, VelmeMex.Products.Categories.PVC_Pipe},
+						{PipeTable.TubeType.PERT, VelmeMex.Products.Categories.PERT_Pipe},
+						{PipeTable.TubeType.PP_R, VelmeMex.Products.Categories.PP_R_Pipe},
+						{PipeTable.TubeType.Polyethylene_Pipe, VelmeMex.Products.Categories.measurement_grp_Polyethylene_pipe},
+						{PipeTable.TubeType.DuctAircondMeasurement, VelmeMex.Products.Categories.diffuser_model_wsp_filter},
+						{PipeTable.TubeType.GridDiffusersMeasurement, VelmeMex.Products.Categories.diffuser_model_wfp_filter}
 					}
 					Return dict(DirectCast(table, PipeTable).Type)
 				Case TypeOf table Is UFHPlateTable
-					Return Products.Categories.UFHPlate
+					Return VelmeMex.Products.Categories.UFHPlate
 				Case TypeOf table Is PipeAccessoryTable
 					Return VelmeMex.Piping.Products.PipeAccessoriesLibrary.LibraryCategory
 			End Select
@@ -372,13 +372,13 @@ Namespace Products
 		''' library is first loaded, so a later request with other units gets the instance already
 		''' cached.
 		''' </summary>
-		Public Overrides Function GetCachedLibrary(category As Products.Categories, type As LibraryType, units As Units) As ProductsLibrary
+		Public Overrides Function GetCachedLibrary(category As VelmeMex.Products.Categories, type As LibraryType, units As Units) As ProductsLibrary
 
 			Select Case category
 
 				' Only Radiator and pipe-accessory libraries are cached here. Every other category
 				' is handled by the base cache.
-				Case Products.Categories.Radiator, VelmeMex.Piping.Products.PipeAccessoriesLibrary.LibraryCategory
+				Case VelmeMex.Products.Categories.Radiator, VelmeMex.Piping.Products.PipeAccessoriesLibrary.LibraryCategory
 
 					'Ελέχγω αν υπάρχει ήδη βιβλιοθήκη με τα ίδια στοιχεία στη μνήμη
 					Dim l As ProductsLibrary = loadedLibraries.FirstOrDefault(Function(library) library.Category = category AndAlso library.Type = type)
@@ -386,7 +386,7 @@ Namespace Products
 					If l Is Nothing Then
 
 						'Δεν ήταν ήδη ανοιγμένη βιβλιοθήκη.
-						If category = Products.Categories.Radiator Then
+						If category = VelmeMex.Products.Categories.Radiator Then
 
 							l = RadiatorsLibrary.GetLibrary(type, units)
 
@@ -432,109 +432,109 @@ Namespace Products
 		''' Every new table starts with one blank model of the matching type. A category not listed
 		''' returns Nothing.
 		''' </summary>
-		Public Overrides Function GetNewTable(Category As Products.Categories) As ModelTable
+		Public Overrides Function GetNewTable(Category As VelmeMex.Products.Categories) As ModelTable
 			Select Case Category
-				Case Products.Categories.AirDiffuser
+				Case VelmeMex.Products.Categories.AirDiffuser
 					Dim t As New AirDiffuserTable()
 					t.Models.Add(New AirDiffuserModel)
 					Return t
-				Case Products.Categories.Burner
+				Case VelmeMex.Products.Categories.Burner
 					Dim t As New BurnerTable()
 					t.Models.Add(New BurnerModel)
 					Return t
-				Case Products.Categories.BufferTank
+				Case VelmeMex.Products.Categories.BufferTank
 					Dim t As New BufferTankTable()
 					t.Models.Add(New BufferTankModel)
 					Return t
-				Case Products.Categories.DHWBoiler
+				Case VelmeMex.Products.Categories.DHWBoiler
 					Dim t As New DHWBoilerTable()
 					t.Models.Add(New DHWBoilerModel)
 					Return t
-				Case Products.Categories.DX_Air_Conditioner_Split_System
+				Case VelmeMex.Products.Categories.DX_Air_Conditioner_Split_System
 					Dim t As New DXAirConditionerSplitSystemTable()
 					t.Models.Add(New DXAirConditionerSplitSystemModel)
 					Return t
-				Case Products.Categories.DX_Air_Conditioner_Out_Door_Units
+				Case VelmeMex.Products.Categories.DX_Air_Conditioner_Out_Door_Units
 					Dim t As New DXAirConditionerOutDoorUnitTable()
 					t.Models.Add(New DXAirConditionerOutDoorUnitModel)
 					Return t
-				Case Products.Categories.DX_Air_Conditioner_In_Door_Units
+				Case VelmeMex.Products.Categories.DX_Air_Conditioner_In_Door_Units
 					Dim t As New DXAirConditionerInDoorUnitTable()
 					t.Models.Add(New DXAirConditionerInDoorUnitModel)
 					Return t
-				Case Products.Categories.Expansion_tank
+				Case VelmeMex.Products.Categories.Expansion_tank
 					Dim t As New ExpansionTankTable()
 					t.Models.Add(New ExpansionTankModel)
 					Return t
-				Case Products.Categories.FCU
+				Case VelmeMex.Products.Categories.FCU
 					Dim t As New FCUTable()
 					t.Models.Add(New FCUModel)
 					Return t
-				Case Products.Categories.Boiler
+				Case VelmeMex.Products.Categories.Boiler
 					Dim t As New HeatBoilerTable()
 					t.Models.Add(New HeatBoilerModel)
 					Return t
-				Case Products.Categories.HRV
+				Case VelmeMex.Products.Categories.HRV
 					Dim t As New HRVTable()
 					t.Models.Add(New HRVModel)
 					Return t
-				Case Products.Categories.Gas_Boiler
+				Case VelmeMex.Products.Categories.Gas_Boiler
 					Dim t As New GasBoilerTable()
 					t.Models.Add(New GasBoilerModel)
 					Return t
-				Case Products.Categories.heat_pump_pool
+				Case VelmeMex.Products.Categories.heat_pump_pool
 					Dim t As New HeatPumpTable()
 					t.Models.Add(New HeatPumpModel)
 					Return t
-				Case Products.Categories.well_pump
+				Case VelmeMex.Products.Categories.well_pump
 					' The first constructor argument is left out, so PumpTable uses its default
 					' for it. Only the pump type differs between the three pump categories.
 					Dim t As New PumpTable(, PumpTable.Types.Well_Pump)
 					t.Models.Add(New PumpModel)
 					Return t
-				Case Products.Categories.heating_cooling_pump
+				Case VelmeMex.Products.Categories.heating_cooling_pump
 					Dim t As New PumpTable(, PumpTable.Types.Heating_Cooling_Pump)
 					t.Models.Add(New PumpModel)
 					Return t
-				Case Products.Categories.pool_pump
+				Case VelmeMex.Products.Categories.pool_pump
 					Dim t As New PumpTable(, PumpTable.Types.Pool_Pump)
 					t.Models.Add(New PumpModel)
 					Return t
-				Case Products.Categories.Radiator
+				Case VelmeMex.Products.Categories.Radiator
 					Dim t As New RadiatorTable()
 					t.Models.Add(New RadiatorModel)
 					Return t
-				Case Products.Categories.Collector, Products.Categories.Manifold, Products.Categories.Small_Diameter_Collector, Products.Categories.Shunt_Manifold
+				Case VelmeMex.Products.Categories.Collector, VelmeMex.Products.Categories.Manifold, VelmeMex.Products.Categories.Small_Diameter_Collector, VelmeMex.Products.Categories.Shunt_Manifold
 					' This map is the inverse of the manifold map in GetModelTableCategory. A
 					' category added to one map needs the other too, or a table made here cannot
 					' be mapped back to its category.
-					Dim dict As New Dictionary(Of Products.Categories, TypeOfManifold) _
+					Dim dict As New Dictionary(Of VelmeMex.Products.Categories, TypeOfManifold) _
 					From {
-					{Products.Categories.Collector, TypeOfManifold.Collector},
-					{Products.Categories.Manifold, TypeOfManifold.Manifold},
-					{Products.Categories.Small_Diameter_Collector, TypeOfManifold.Small_Diameter_Collector},
-					{Products.Categories.Shunt_Manifold, TypeOfManifold.Shunt_Manifold}
+					{VelmeMex.Products.Categories.Collector, TypeOfManifold.Collector},
+					{VelmeMex.Products.Categories.Manifold, TypeOfManifold.Manifold},
+					{VelmeMex.Products.Categories.Small_Diameter_Collector, TypeOfManifold.Small_Diameter_Collector},
+					{VelmeMex.Products.Categories.Shunt_Manifold, TypeOfManifold.Shunt_Manifold}
 					}
 					Dim t As New ManifoldTable(, dict(Category))
 					t.Models.Add(New ManifoldModel)
 					Return t
 
-				Case Products.Categories.PVC_Pipe, Products.Categories.PERT_Pipe, Products.Categories.PP_R_Pipe, Products.Categories.measurement_grp_Polyethylene_pipe, Products.Categories.diffuser_model_wsp_filter, Products.Categories.diffuser_model_wfp_filter
+				Case VelmeMex.Products.Categories.PVC_Pipe, VelmeMex.Products.Categories.PERT_Pipe, VelmeMex.Products.Categories.PP_R_Pipe, VelmeMex.Products.Categories.measurement_grp_Polyethylene_pipe, VelmeMex.Products.Categories.diffuser_model_wsp_filter, VelmeMex.Products.Categories.diffuser_model_wfp_filter
 					' This map is the inverse of the pipe map in GetModelTableCategory and must be
 					' kept in step with it. The new table is named with the category's ToString
 					' text.
-					Dim dict As New Dictionary(Of Products.Categories, PipeTable.TubeType) From {
-				{Products.Categories.PP_R_Pipe, PipeTable.TubeType.PP_R},
-				{Products.Categories.PVC_Pipe, PipeTable.TubeType.PVC},
-				{Products.Categories.PERT_Pipe, PipeTable.TubeType.PERT},
-				{Products.Categories.measurement_grp_Polyethylene_pipe, PipeTable.TubeType.Polyethylene_Pipe},
-				{Products.Categories.diffuser_model_wsp_filter, PipeTable.TubeType.DuctAircondMeasurement},
-				{Products.Categories.diffuser_model_wfp_filter, PipeTable.TubeType.GridDiffusersMeasurement}
+					Dim dict As New Dictionary(Of VelmeMex.Products.Categories, PipeTable.TubeType) From {
+				{VelmeMex.Products.Categories.PP_R_Pipe, PipeTable.TubeType.PP_R},
+				{VelmeMex.Products.Categories.PVC_Pipe, PipeTable.TubeType.PVC},
+				{VelmeMex.Products.Categories.PERT_Pipe, PipeTable.TubeType.PERT},
+				{VelmeMex.Products.Categories.measurement_grp_Polyethylene_pipe, PipeTable.TubeType.Polyethylene_Pipe},
+				{VelmeMex.Products.Categories.diffuser_model_wsp_filter, PipeTable.TubeType.DuctAircondMeasurement},
+				{VelmeMex.Products.Categories.diffuser_model_wfp_filter, PipeTable.TubeType.GridDiffusersMeasurement}
 			}
 					Dim t As New PipeTable(Category.ToString, dict(Category))
 					t.Models.Add(New PipeModel)
 					Return t
-				Case Products.Categories.UFHPlate
+				Case VelmeMex.Products.Categories.UFHPlate
 					Dim t As New UFHPlateTable()
 					t.Models.Add(New UFHPlateModel)
 					Return t
@@ -550,27 +550,27 @@ Namespace Products
 			' Categories with an empty Case, and any category not listed, import nothing, and the
 			' library is not saved for them.
 			Select Case ProductsLib.Category
-				Case Products.Categories.Burner
+				Case VelmeMex.Products.Categories.Burner
 					ImportBurners(ds, ProductsLib)
-				Case Products.Categories.Cooler
-				Case Products.Categories.DHWBoiler
+				Case VelmeMex.Products.Categories.Cooler
+				Case VelmeMex.Products.Categories.DHWBoiler
 					ImportDHWBoilers(ds, ProductsLib)
-				Case Products.Categories.drainage_pool
-				Case Products.Categories.Expansion_tank
+				Case VelmeMex.Products.Categories.drainage_pool
+				Case VelmeMex.Products.Categories.Expansion_tank
 					ImportExpTanks(ds, ProductsLib)
-				Case Products.Categories.exploitation_control_pool
-				Case Products.Categories.FCU
+				Case VelmeMex.Products.Categories.exploitation_control_pool
+				Case VelmeMex.Products.Categories.FCU
 					ImportFCUs(ds, ProductsLib)
-				Case Products.Categories.filter_pool
-				Case Products.Categories.Boiler
+				Case VelmeMex.Products.Categories.filter_pool
+				Case VelmeMex.Products.Categories.Boiler
 					ImportHeatingBoilers(ds, ProductsLib)
-				Case Products.Categories.heat_pump_pool
+				Case VelmeMex.Products.Categories.heat_pump_pool
 					ImportHeatPumps(ds, ProductsLib)
-				Case Products.Categories.Radiator
+				Case VelmeMex.Products.Categories.Radiator
 					ImportRadiators(ds, ProductsLib)
-				Case Products.Categories.water_treatment_pool
-				Case Products.Categories.pump_pool
-				Case Products.Categories.well_wcflow
+				Case VelmeMex.Products.Categories.water_treatment_pool
+				Case VelmeMex.Products.Categories.pump_pool
+				Case VelmeMex.Products.Categories.well_wcflow
 			End Select
 		End Sub
 
@@ -888,7 +888,7 @@ Namespace Products
 		''' <summary>
 		''' No heating category has an updater; every call returns Nothing.
 		''' </summary>
-		Public Overrides Function GetProductsUpdater(cat As Products.Categories) As ProductsUpdater
+		Public Overrides Function GetProductsUpdater(cat As VelmeMex.Products.Categories) As ProductsUpdater
 
 			Select Case cat
 

@@ -81,13 +81,13 @@ Namespace Reports
 					' Rows are numbered from 1 by list position; an empty list leaves only the
 					' header row.
 					.AddCell(((LOM.IndexOf(lomItem) + 1)).ToString)
-					.AddCell(lomItem.Name, HorizontalAlignment:=Style.HorizontalAlignments.Left)
-					.AddCell(lomItem.Description, HorizontalAlignment:=Style.HorizontalAlignments.Left)
+					.AddCell(lomItem.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
+					.AddCell(lomItem.Description, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
 					.AddCell(lomItem.Model)
 					.AddCell(lomItem.QuantityWithUnit)
 					' KeyReference must be a Model with a Table, or the cast or the Table access
 					' throws.
-					.AddCell(CType(lomItem.KeyReference, Model).Table.ManufacturerName, HorizontalAlignment:=Style.HorizontalAlignments.Center, VerticalAlignment:=Style.VerticalAlignments.Middle)
+					.AddCell(CType(lomItem.KeyReference, Model).Table.ManufacturerName, aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.Middle)
 					.AddCell(lomItem.Code)
 				Next
 			End With

@@ -76,13 +76,13 @@ Namespace Reports
 					' Rows are numbered from 1 by list position; an empty list leaves only the
 					' header row.
 					.AddCell(((Boq.IndexOf(boqItem) + 1)).ToString)
-					.AddCell(boqItem.Name, HorizontalAlignment:=Style.HorizontalAlignments.Left)
-					.AddCell(boqItem.Description, HorizontalAlignment:=Style.HorizontalAlignments.Left)
+					.AddCell(boqItem.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
+					.AddCell(boqItem.Description, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
 					.AddCell(boqItem.Model)
 					.AddCell(boqItem.QuantityWithUnit)
 					' KeyReference must be a Model with a Table, or the cast or the Table access
 					' throws.
-					.AddCell(CType(boqItem.KeyReference, Model).Table.ManufacturerName, HorizontalAlignment:=Style.HorizontalAlignments.Center, VerticalAlignment:=Style.VerticalAlignments.Middle)
+					.AddCell(CType(boqItem.KeyReference, Model).Table.ManufacturerName, aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.Middle)
 					.AddCell(boqItem.Code)
 				Next
 			End With

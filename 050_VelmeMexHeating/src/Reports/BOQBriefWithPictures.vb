@@ -96,7 +96,7 @@ Public Class BOQBriefWithPictures
                 .AddCell(Item.QuantityWithUnit, , , , Style.VerticalAlignments.Middle)
                 ' KeyReference must be a Products.Model. Any other type throws
                 ' InvalidCastException here and stops the whole section.
-                .AddCell(DirectCast(Item.KeyReference, Products.Model).Table.ManufacturerName, , , , Style.VerticalAlignments.Middle)
+                .AddCell(DirectCast(Item.KeyReference, VelmeMex.Products.Model).Table.ManufacturerName, , , , Style.VerticalAlignments.Middle)
                 .AddCell(Item.Code, , , , Style.VerticalAlignments.Middle)
             Next
         End With

@@ -113,7 +113,7 @@ Namespace Reports
                     .AddCell(branch.Node2Name, , , Style.HorizontalAlignments.Centered)
                     ' Throws if Model is not a Products.Model, and fails on Nothing when Name is
                     ' read.
-                    .AddCell(CType(branch.Model, Products.Model).Name, , , Style.HorizontalAlignments.Left)
+                    .AddCell(CType(branch.Model, VelmeMex.Products.Model).Name, , , Style.HorizontalAlignments.Left)
                     ' Length uses one decimal and the other values use two. N formats use the
                     ' current culture's separators.
                     .AddCells(New String() {String.Format("{0:N1}", branch.Length),

@@ -190,7 +190,7 @@ Public Class DXAirConditionerSketcher
     ''' Dispatch is on the exact runtime type; a subclass or any other model type throws
     ''' KeyNotFoundException. Only the matching lambda runs.
     ''' </summary>
-    Public Function GetModel2dFigures(document As vdDocument, model As Products.Model, selected As Boolean, sketchType As Sketcher2D.SketchType) As List(Of vdFigure)
+    Public Function GetModel2dFigures(document As vdDocument, model As VelmeMex.Products.Model, selected As Boolean, sketchType As Sketcher2D.SketchType) As List(Of vdFigure)
 
         Dim productClassesAndFunctions As New Dictionary(Of Type,
                 Func(Of List(Of vdFigure)))
@@ -247,7 +247,7 @@ Public Class DXAirConditionerSketcher
     ''' Same exact-type dispatch as the 2D version, with the same KeyNotFoundException for unlisted
     ''' types.
     ''' </summary>
-    Private Function GetModel3DFiguresPlusPorts(document As vdDocument, model As Products.Model, selected As Boolean,
+    Private Function GetModel3DFiguresPlusPorts(document As vdDocument, model As VelmeMex.Products.Model, selected As Boolean,
                                                 curveResolution As Integer,
                                                 viewType As ViewTypes3D, lAssemblyView As Boolean) As List(Of vdFigure)
         Dim penColor As Color = GetProperColor3D(selected)

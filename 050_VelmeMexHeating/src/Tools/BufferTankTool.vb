@@ -559,7 +559,7 @@ Namespace Tools
                         MsgBox($"{NotConnected}{vbCrLf}{ΝotAllowed}{vbCrLf}{Because}", MsgBoxStyle.Exclamation, why)
                         Return ret
                     End If
-                    Dim model As Products.Model = SelectModel(bTank)
+                    Dim model As VelmeMex.Products.Model = SelectModel(bTank)
                     If model IsNot Nothing Then
                         ' Table and model change together, table first, so the new model belongs
                         ' to the table already set. The grid's model list is then refilled from
@@ -711,9 +711,9 @@ Namespace Tools
         ''' Offers the products of the current model's category from the project's tables. Returns
         ''' Nothing when the dialog is cancelled, and callers then leave the tank unchanged.
         ''' </summary>
-        Private Shared Function SelectModel(ByVal buffer As BufferTank) As Products.Model
+        Private Shared Function SelectModel(ByVal buffer As BufferTank) As VelmeMex.Products.Model
 
-            Dim category = Products.Manager.Instance.GetModelCategory(buffer.Model)
+            Dim category = VelmeMex.Products.Manager.Instance.GetModelCategory(buffer.Model)
             Dim tables = buffer.Project.GetProductTables(category)
             Dim frm = New frmSelectProjectProducts(category, tables, buffer.Project)
             If frm.ShowDialog(buffer.Model) = Windows.Forms.DialogResult.OK Then

@@ -597,7 +597,7 @@ Namespace Tools
 
             Select Case propertyPath.ToLowerInvariant
                 Case "unbound_modeltable"
-                    Dim model As Products.Model = SelectModel(hgen)
+                    Dim model As VelmeMex.Products.Model = SelectModel(hgen)
                     If Not (model Is Nothing) Then
                         changes.Add(New Undo.UndoableChange(hgen, "ModelTable", model.Table, hgen.ProductTable))
                         ' The model itself changes only under Free sizing. Otherwise just the
@@ -688,9 +688,9 @@ Namespace Tools
         ''' Offers the project's tables in the category of the current model. Returns Nothing when
         ''' the dialog is not confirmed.
         ''' </summary>
-        Private Shared Function SelectModel(hgen As Elements.HeatGenerator) As Products.Model
-            Dim cat As Products.Categories = Products.Manager.Instance.GetModelCategory(hgen.ProductModel)
-            Dim tables As IEnumerable(Of Products.ModelTable) = hgen.Project.GetProductTables(cat)
+        Private Shared Function SelectModel(hgen As Elements.HeatGenerator) As VelmeMex.Products.Model
+            Dim cat As VelmeMex.Products.Categories = VelmeMex.Products.Manager.Instance.GetModelCategory(hgen.ProductModel)
+            Dim tables As IEnumerable(Of VelmeMex.Products.ModelTable) = hgen.Project.GetProductTables(cat)
             Dim frmModels As New Products.UI.frmSelectProjectProducts(cat, tables, hgen.Project)
 
             If frmModels.ShowDialog(hgen.ProductModel) = DialogResult.OK Then

@@ -40,7 +40,7 @@ Namespace Tools
         ''' diffusers for supply and return.
         ''' </summary>
         Private Function GetDuctedFanCoilUnitsGroup() As RibbonGroup
-            Dim stFCUImage As String = Products.Manager.Instance.ImageName(Products.Categories.FCUnit)
+            Dim stFCUImage As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.FCUnit)
             Dim stAirDuct As String = "heating\pipe1_16.png"
             Dim stSupply As String = "Common\diffuser_ceiling_supply_16.png"
             Dim stReturn As String = "Common\diffuser_ceiling_return_16.png"
@@ -69,9 +69,9 @@ Namespace Tools
         ''' diffuser.
         ''' </summary>
         Private Function GetDuctDesignerGroup() As RibbonGroup
-            Dim stHRVImage As String = Products.Manager.Instance.ImageName(Products.Categories.HeatRecVentil)
+            Dim stHRVImage As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.HeatRecVentil)
             Dim stAirDuct As String = "heating\pipe1_16.png"
-            Dim stAirDiffuser As String = Products.Manager.Instance.ImageName(Products.Categories.AirDiffuser)
+            Dim stAirDiffuser As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.AirDiffuser)
 
             Dim Grp As New RibbonGroup("GroupDuctDesigner", SimpleLocalization.L("Air Ducts", "Αεραγωγοί"))
             Grp.Tools.Add(New StateButton("HeatRecoveryVentilatorTool", "", SimpleLocalization.L("Heat Recovery Ventilator", "Εξαεριστήρας με ανάκτηση θερμότητας (VAM)"), stHRVImage, stHRVImage, Tool.ToolSize.Normal))
@@ -87,7 +87,7 @@ Namespace Tools
             Dim stDoublePipe As String = "heating\pipes_16.png"
             Dim stLoopPipe As String = "heating\pipe1_16.png"
             Dim stColumn As String = "heating\pipe_column_16.png"
-            Dim stManifold As String = Products.Manager.Instance.ImageName(Products.Categories.Renovation)
+            Dim stManifold As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Renovation)
 
             ' Unlike the other module groups, this group sets no licence-based visibility.
             Dim Grp As New RibbonGroup("GroupPiping", _Strings.LocalizedString("GroupPiping"))

@@ -130,7 +130,7 @@ Namespace Tools
 
             ' The image name comes from the product manager for this category, so the button shows
             ' the same symbol as the product category.
-            Dim Mkod = Products.Manager.Instance.ImageName(Categories.HeatPump_Mono)
+            Dim Mkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.HeatPump_Mono)
             ' The first argument is the tool key, and the image name is passed to both image
             ' slots, so the button looks the same in either state.
             GroupHeatGenerators.Tools.Add(New StateButton("HeatPumpMonoTool", "", _Strings.LocalizedString("Tool_HeatPumpMono"), Mkod, Mkod))
@@ -140,10 +140,10 @@ Namespace Tools
             Dim SPkod = "common\heatpump_split_16.png"
             GroupHeatGenerators.Tools.Add(New StateButton("HeatPumpSplitTool", "", _Strings.LocalizedString("Tool_HeatPumpSplit"), SPkod, SPkod))
 
-            Dim Bkod = Products.Manager.Instance.ImageName(Categories.BoilerCond)
+            Dim Bkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.BoilerCond)
             GroupHeatGenerators.Tools.Add(New StateButton("WallhungBoilerTool", "", _Strings.LocalizedString("Tool_WallhungBoiler"), Bkod, Bkod))
 
-            Dim BStdkod = Products.Manager.Instance.ImageName(Categories.BoilerStandar)
+            Dim BStdkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.BoilerStandar)
             GroupHeatGenerators.Tools.Add(New StateButton("HeatingBoilerTool", "", _Strings.LocalizedString("Tool_HeatingBoiler"), BStdkod, BStdkod))
 
             ' Only some groups set a layout direction; groups that leave it unset keep the
@@ -155,16 +155,16 @@ Namespace Tools
         Private Function GetBoilerRoomGroup() As RibbonGroup
             Dim GroupApparatus As RibbonGroup = New RibbonGroup("GroupApparatus", _Strings.LocalizedString("GroupBoilerRoom"))
 
-            Dim Kod = Products.Manager.Instance.ImageName(Categories.Manifold_Standar)
+            Dim Kod = VelmeMex.Products.Manager.Instance.ImageName(Categories.Manifold_Standar)
             GroupApparatus.Tools.Add(New StateButton("MainManifoldTool", "", _Strings.LocalizedString("Tool_MainManifold"), Kod, Kod))
 
             Dim Custom = "common\custom_collector_boiler_room_16.png"
             GroupApparatus.Tools.Add(New StateButton("CustomManifoldTool", "", _Strings.LocalizedString("Tool_CustomManifold"), Custom, Custom))
 
-            Dim Pkod = Products.Manager.Instance.ImageName(Categories.Pump)
+            Dim Pkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.Pump)
             GroupApparatus.Tools.Add(New StateButton("PumpTool", "", _Strings.LocalizedString("Tool_Pump"), Pkod, Pkod))
 
-            Dim BTankkod = Products.Manager.Instance.ImageName(Categories.BufferTank)
+            Dim BTankkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.BufferTank)
             ' This caption comes from a two-language pair through SimpleLocalization rather than
             ' from _Strings.
             GroupApparatus.Tools.Add(New StateButton("BufferTankTool", "", SimpleLocalization.L("Buffer tank", "Δοχείο αδράνειας"), BTankkod, BTankkod))
@@ -176,13 +176,13 @@ Namespace Tools
         Private Function GetHeatEmittersGroup() As RibbonGroup
             Dim GroupHeatEmitters As RibbonGroup = New RibbonGroup("GroupHeatEmitters", _Strings.LocalizedString("GroupHeatEmitters"))
 
-            Dim Rkod = Products.Manager.Instance.ImageName(Categories.Radiator)
+            Dim Rkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.Radiator)
             GroupHeatEmitters.Tools.Add(New StateButton("RadiatorTool", "", _Strings.LocalizedString("Tool_Radiator"), Rkod, Rkod))
 
-            Dim FCUkod = Products.Manager.Instance.ImageName(Categories.FCU)
+            Dim FCUkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.FCU)
             GroupHeatEmitters.Tools.Add(New StateButton("FCUTool", "", _Strings.LocalizedString("Tool_FCU"), FCUkod, FCUkod))
 
-            Dim DHWkod = Products.Manager.Instance.ImageName(Categories.DHW_Boiler)
+            Dim DHWkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.DHW_Boiler)
             GroupHeatEmitters.Tools.Add(New StateButton("DHWBoilerTool", "", _Strings.LocalizedString("Tool_DHWBoiler"), DHWkod, DHWkod))
 
             Dim HFloorkod = "heating\floorheating_16.png"
@@ -197,13 +197,13 @@ Namespace Tools
             ' through _Strings, so they stay the same whatever _Language is.
             Dim GroupDXAirConditioners As RibbonGroup = New RibbonGroup("GroupDXAirConditioners", "DX")
 
-            Dim Symbol = Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_Split)
+            Dim Symbol = VelmeMex.Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_Split)
             GroupDXAirConditioners.Tools.Add(New StateButton("DXAirConditionerSplitTool", "", "Split κλιματιστικό απευθείας εκτόνωσης (DX)", Symbol, Symbol))
 
-            Symbol = Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_OutDoorUnit)
+            Symbol = VelmeMex.Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_OutDoorUnit)
             GroupDXAirConditioners.Tools.Add(New StateButton("DXAirConditionerOutDoorTool", "", "Εξωτερική μονάδα κλιματιστικού απευθείας εκτόνωσης (DX)", Symbol, Symbol))
 
-            Symbol = Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_InDoorUnit)
+            Symbol = VelmeMex.Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_InDoorUnit)
             GroupDXAirConditioners.Tools.Add(New StateButton("DXAirConditionerInDoorTool", "", "Εσωτερική μονάδα κλιματιστικού απευθείας εκτόνωσης (DX)", Symbol, Symbol))
 
             ' No layout direction is set here, so this group keeps the RibbonGroup default.

@@ -75,20 +75,20 @@ Namespace Products
 
         ''' <summary>
         ''' The families of the given function whose other properties match; a value of None for
-        ''' any other argument leaves that property free.
+        ''' any other argument (or leaving it out) leaves that property free.
         ''' </summary>
         Public Function FindAccessories(ByVal [function] As PipeAccessoryTable.PrimaryFunction,
                                         ByVal operation As PipeAccessoryTable.ModeOfOperation,
                                         ByVal material As PipeAccessoryTable.AccessoryMaterial,
                                         ByVal ways As PipeAccessoryTable.NoOfWaysAndShape,
-                                        ByVal handle As PipeAccessoryTable.OperationHandleShape,
-                                        ByVal handleColor As PipeAccessoryTable.ColorOfHandle,
-                                        ByVal connection1 As ModelConnection.Connections,
-                                        ByVal thread1 As ModelConnection.ThreadStandard,
-                                        ByVal threadType1 As ModelConnection.TypeOfThread,
-                                        ByVal connection2 As ModelConnection.Connections,
-                                        ByVal thread2 As ModelConnection.ThreadStandard,
-                                        ByVal threadType2 As ModelConnection.TypeOfThread) As List(Of PipeAccessoryTable)
+                                        Optional ByVal handle As PipeAccessoryTable.OperationHandleShape = PipeAccessoryTable.OperationHandleShape.None,
+                                        Optional ByVal handleColor As PipeAccessoryTable.ColorOfHandle = PipeAccessoryTable.ColorOfHandle.None,
+                                        Optional ByVal connection1 As ModelConnection.Connections = ModelConnection.Connections.None,
+                                        Optional ByVal thread1 As ModelConnection.ThreadStandard = ModelConnection.ThreadStandard.None,
+                                        Optional ByVal threadType1 As ModelConnection.TypeOfThread = ModelConnection.TypeOfThread.None,
+                                        Optional ByVal connection2 As ModelConnection.Connections = ModelConnection.Connections.None,
+                                        Optional ByVal thread2 As ModelConnection.ThreadStandard = ModelConnection.ThreadStandard.None,
+                                        Optional ByVal threadType2 As ModelConnection.TypeOfThread = ModelConnection.TypeOfThread.None) As List(Of PipeAccessoryTable)
             Return GetAccessories.Where(
                 Function(t) t.Function = [function] AndAlso
                     (operation = PipeAccessoryTable.ModeOfOperation.None OrElse t.OperationMode = operation) AndAlso

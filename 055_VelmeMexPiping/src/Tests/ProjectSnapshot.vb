@@ -30,16 +30,16 @@ Public Class ProjectSnapshot
     End Sub
 
     Private Function GetElementsTabulated() As String
-        If Elements.None Then Return String.Empty
-        Dim tbl = New Text.Table(Of IElement)(Elements, "Name", "TypeName", "Floor")
+        If Not Elements.Any Then Return String.Empty
+        Dim tbl = New TSystem.Text.Table(Of Architectural.Elements.Element)(Elements, "Name", "TypeName", "Floor")
         Return tbl.Stringify()
     End Function
 
     Private Function GetPipeRoutesTabulated() As String
-        If project.PipeRoutes.None Then Return String.Empty
+        If Not project.PipeRoutes.Any Then Return String.Empty
         ' WithNewColumnHeader finds columns by the names given to the table, so these strings and
         ' the header renames must stay in step.
-        Dim tbl = New Text.Table(Of PipeRoute)(project.PipeRoutes, "Name", "PipeFluid", "FromElement", "ToElement", "PipeNames", "TwinName", "G_loop") _
+        Dim tbl = New TSystem.Text.Table(Of PipeRoute)(project.PipeRoutes, "Name", "PipeFluid", "FromElement", "ToElement", "PipeNames", "TwinName", "G_loop") _
             .WithNewColumnHeader("TwinName", "Twin") _
             .WithNewColumnHeader("FromElement", "From") _
             .WithNewColumnHeader("ToElement", "To") _

@@ -100,7 +100,7 @@ Public MustInherit Class PumpTool : Implements ITool
 
     Private ReadOnly Property ViewAction As Boolean
         Get
-            Return Util.IsInViewAction(document)
+            Return Architectural.Tools.Util.IsInViewAction(document)
         End Get
     End Property
 
@@ -283,7 +283,7 @@ Public MustInherit Class PumpTool : Implements ITool
 
             ' A copy is positioned for the preview so the pump's own Point is not reassigned while
             ' dragging.
-            Dim PumpCopy As Pump = GetCopy(Of Pump)(Pump)
+            Dim PumpCopy As Pump = VelmeMex.Reflection.CopyUtil.GetCopy(Of Pump)(Pump)
             PumpCopy.Point = Projection
             GeoList.AddRange(PumpCopy.GetSketch(document.vdDoc, False, Sketcher2D.SketchType.BothProjections).Figures)
         Else

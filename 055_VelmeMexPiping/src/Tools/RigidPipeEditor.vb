@@ -138,7 +138,7 @@ Namespace Tools
 			' For heating water return, the segments are linked from the far element to the near
 			' one.
 			If pipeFluid = PipeRunningFluid.HeatingWaterReturn Then
-				Util.Swap(fromElement, toElement)
+				Dim swapped = fromElement : fromElement = toElement : toElement = swapped
 			End If
 
 			Dim pipes As New List(Of ConnectionPipe)

@@ -559,7 +559,7 @@ Public Class frmElementAccessories
 		Get
 			' The format name must equal the literal "PipeAccessory" used by SendToClipboard and
 			' GetListFromClipboard.
-			Return Util.ClipboardContainsData(GetType(PipeAccessory).Name)
+			Return VelmeMex.WindowsForms.Util.ClipboardContainsData(GetType(PipeAccessory).Name)
 		End Get
 	End Property
 

@@ -29,7 +29,7 @@ Public Class frmProjectPipesTagSettings
     Public Sub New(project As IProjectWithPiping, afterCalculate As System.Action)
         ' This call is required by the designer.
         InitializeComponent()
-        SetFont(Me, )
+        VelmeMex.WindowsForms.Fonts.SetFont(Me, )
         ' Add any initialization after the InitializeComponent() call.
         _Project = project
         Me.afterCalculate = afterCalculate

@@ -132,8 +132,8 @@ Namespace UI
             With Me.cbFrictionFactor
                 .Items.Clear()
 
-                .Items.Add(New ComboBoxItem("Colebrook", Elements.friction_factor_from_equation.Colebrook))
-                .Items.Add(New ComboBoxItem("Churchill", Elements.friction_factor_from_equation.Churchill))
+                .Items.Add(New ComboBoxItem("Colebrook", PipeSettings.FrictionFactorEquation.Colebrook))
+                .Items.Add(New ComboBoxItem("Churchill", PipeSettings.FrictionFactorEquation.Churchill))
 
             End With
 

@@ -432,7 +432,7 @@ Public Class pnlPipingSystems
             ' The toolset is built once. The enabled state is refreshed on every read.
             If MyToolset Is Nothing Then
                 MyToolset = New Toolset(Me.Name)
-                Dim tab As New RibbonTab("TabGeneral")
+                Dim tab As New RibbonTab("TabGeneral", "General")
                 MyToolset.Ribbon.AddTabs(tab)
 
                 Dim TG_PSystems As New RibbonGroup("GroupPSystems", MyStrings("GroupPSystems"))
@@ -522,7 +522,7 @@ Public Class pnlPipingSystems
             For Each s In _pnlLibSystems.SelectedSystems
                 Dim ps = s
                 changes.Add(UndoableChange.AddToList(ps, ActiveProject.PipeSettings.PipingSystems, Nothing, "", -1))
-                Dim modelChanges = Util.CheckForModelAndAdd(ActiveProject, ps.PipeModel)
+                Dim modelChanges = VelmeMex.Products.Util.CheckForModelAndAdd(DirectCast(ActiveProject, IProjectWithProducts), ps.PipeModel)
                 Dim modelCarriesThrough = addedModels.GetItem(Function(item) item.guid.Equals(ps.PipeModel.guid)) IsNot Nothing
                 If modelCarriesThrough = False Then
                     changes.AddRange(modelChanges)
@@ -531,7 +531,7 @@ Public Class pnlPipingSystems
 
                 For Each ft As PipingSystem.FittingTypes In ps.CompatibleFittingTypes
                     If ps.FittingFamily(ft) IsNot Nothing Then
-                        Dim tableChanges = Util.CheckForTableAndAdd(ActiveProject, ps.FittingFamily(ft))
+                        Dim tableChanges = VelmeMex.Products.Util.CheckForTableAndAdd(DirectCast(ActiveProject, IProjectWithProducts), ps.FittingFamily(ft))
                         Dim accessoryCarriesThrough = addedModels.GetItem(Function(item) item.guid.Equals(ps.FittingFamily(ft).guid)) IsNot Nothing
                         If accessoryCarriesThrough = False Then
                             changes.AddRange(tableChanges)

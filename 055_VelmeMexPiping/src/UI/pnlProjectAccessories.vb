@@ -224,7 +224,7 @@ Public Class pnlProjectAccessories
                     Return False
                 End If
 
-                Dim accLib As PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessory, , _project.Units)
+                Dim accLib As PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessory, VelmeMex.Libraries.LibraryType.Standard, _project.Units)
                 Dim ChangedProjectAccessories = New List(Of TSystem.Tuple(Of PipeAccessoryTable, PipeAccessoryTable))
 
                 ' Families are matched to the library by guid. Project families with no library
@@ -299,7 +299,7 @@ Public Class pnlProjectAccessories
         If MsgBox(askText, MsgBoxStyle.Question + MsgBoxStyle.YesNo, resetCaption) = MsgBoxResult.No Then Return
 
         'Get current accessories family table from material library
-        Dim accLib As PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessory, , _project.Units)
+        Dim accLib As PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessory, VelmeMex.Libraries.LibraryType.Standard, _project.Units)
         Dim libraryFamily As PipeAccessoryTable = accLib.GetTable(ActiveAccessory.guid)
 
         'Check if accessory family exists

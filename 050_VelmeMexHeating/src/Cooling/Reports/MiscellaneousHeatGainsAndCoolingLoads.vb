@@ -154,18 +154,18 @@ Namespace Cooling.Reports
                 .AddCell(_project.CoolingSettings.RTFAirCirculationName, _doc.GetStyle("Small"))
                 ' Spans the air-circulation and floor-mass rows because w1 depends on both. The
                 ' third column therefore has three cells across four rows.
-                .AddCell($"w<sub>1</sub> = {w1:N3}", _doc.GetStyle("Small"), horizontalalignment:=Style.HorizontalAlignments.Center, rowspan:=2)
+                .AddCell($"w<sub>1</sub> = {w1:N3}", _doc.GetStyle("Small"), aHorizontalAlignment:=Style.HorizontalAlignments.Center, nRowSpan:=2)
 
                 .AddCell("Ειδική μάζα δαπέδου", _doc.GetStyle("HeaderSmall"), Document.ReportTableHeaderColor)
                 .AddCell(_project.CoolingSettings.RTFFloorMassName, _doc.GetStyle("Small"))
 
                 .AddCell("Τύπος φωτιστικών, επίπλωσης", _doc.GetStyle("HeaderSmall"), Document.ReportTableHeaderColor)
                 .AddCell($"{_project.CoolingSettings.RTFFurnishingName}", _doc.GetStyle("Small"))
-                .AddCell($"v<sub>0</sub> = {v0:N3}", _doc.GetStyle("Small"), horizontalalignment:=Style.HorizontalAlignments.Center)
+                .AddCell($"v<sub>0</sub> = {v0:N3}", _doc.GetStyle("Small"), aHorizontalAlignment:=Style.HorizontalAlignments.Center)
 
                 .AddCell("Κατασκευή περιβλήματος", _doc.GetStyle("HeaderSmall"), Document.ReportTableHeaderColor)
                 .AddCell($"{_project.CoolingSettings.RTFRoomEnvelopeName}", _doc.GetStyle("Small"))
-                .AddCell($"v<sub>1</sub> = {v1:N3}", _doc.GetStyle("Small"), horizontalalignment:=Style.HorizontalAlignments.Center)
+                .AddCell($"v<sub>1</sub> = {v1:N3}", _doc.GetStyle("Small"), aHorizontalAlignment:=Style.HorizontalAlignments.Center)
 
             End With
 

@@ -347,7 +347,7 @@ Namespace Libraries.UI
 
             ' The form is created on first use with the units current at that time, and later
             ' Units changes do not reach it.
-            If _frmSelectPipeFromLibrary Is Nothing Then _frmSelectPipeFromLibrary = New Products.UI.frmSelectLibProducts(_Units, Products.UI.frmSelectLibProducts.Modes.Compilation, Applications.Application.Current.Language, Products.Categories.FlexiblePipes)
+            If _frmSelectPipeFromLibrary Is Nothing Then _frmSelectPipeFromLibrary = New Products.UI.frmSelectLibProducts(_Units, Products.UI.frmSelectLibProducts.Modes.Compilation, Applications.Application.Current.Language, VelmeMex.Products.Categories.FlexiblePipes)
             ' Returns Nothing when the dialog is cancelled or no model is picked.
             If _frmSelectPipeFromLibrary.ShowDialog(CurrentFSystem.TubeModel, Nothing) = DialogResult.OK AndAlso _frmSelectPipeFromLibrary.SelectedModel IsNot Nothing Then
                 Return _frmSelectPipeFromLibrary.SelectedModel
@@ -496,10 +496,10 @@ Namespace Libraries.UI
             ' The pipe table is looked up by guid in the standard library, then in the user
             ' library. If it is in neither, it is added to the user library under the manufacturer
             ' "Undefined", which is created if missing.
-            Dim pipesLibrary As Products.ProductsLibrary = Products.Manager.Instance.GetCachedLibrary(Products.Categories.FlexiblePipes, VelmeMex.Libraries.LibraryType.Standard, _Units)
-            Dim table As Products.ModelTable = pipesLibrary.GetTable(newSystem.TubeTable.guid)
+            Dim pipesLibrary As VelmeMex.Products.ProductsLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.FlexiblePipes, VelmeMex.Libraries.LibraryType.Standard, _Units)
+            Dim table As VelmeMex.Products.ModelTable = pipesLibrary.GetTable(newSystem.TubeTable.guid)
             If table Is Nothing Then
-                pipesLibrary = Products.Manager.Instance.GetCachedLibrary(Products.Categories.FlexiblePipes, VelmeMex.Libraries.LibraryType.User, _Units)
+                pipesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.FlexiblePipes, VelmeMex.Libraries.LibraryType.User, _Units)
                 table = pipesLibrary.GetTable(newSystem.TubeTable.guid)
                 If table Is Nothing Then
                     pipesLibrary.Tables.Add(newSystem.TubeTable)
@@ -524,7 +524,7 @@ Namespace Libraries.UI
             ' Only a value that converts to True also reloads the flexible pipe table nodes.
             ' Nothing or False refreshes the floor system nodes alone.
             If lReloadPipes IsNot Nothing AndAlso CBool(lReloadPipes) Then
-                RaiseEvent GenericEvent(Me, "ReloadTableNodes", Products.Categories.FlexiblePipes)
+                RaiseEvent GenericEvent(Me, "ReloadTableNodes", VelmeMex.Products.Categories.FlexiblePipes)
             End If
             RaiseEvent GenericEvent(Me, "ReloadFSystemNodes", Nothing)
         End Sub
@@ -534,7 +534,7 @@ Namespace Libraries.UI
             ' The form is reused, but its tables are reset each time because the project's pipes
             ' may have changed since the last call.
             If _frmSelectPipeFromProject Is Nothing Then
-                _frmSelectPipeFromProject = New Products.UI.frmSelectProjectProducts(Products.Categories.FlexiblePipes, _project.FlexiblePipes, _project)
+                _frmSelectPipeFromProject = New Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.FlexiblePipes, _project.FlexiblePipes, _project)
             Else
                 _frmSelectPipeFromProject.ProductTables = _project.FlexiblePipes
             End If

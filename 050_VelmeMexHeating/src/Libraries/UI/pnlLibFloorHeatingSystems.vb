@@ -140,10 +140,10 @@ Public Class pnlLibFloorHeatingSystems
         LibCovers = New FloorHeatingCovers(LibraryType.VelmeMex, _Units)
 
         TubesTables.Clear()
-        For Each libtable In Products.Manager.Instance.GetCachedLibrary(Categories.HeatingPipes, LibraryType.VelmeMex, _Units).Tables
+        For Each libtable In VelmeMex.Products.Manager.Instance.GetCachedLibrary(Categories.HeatingPipes, LibraryType.VelmeMex, _Units).Tables
             TubesTables.Add(CType(libtable, Piping.Products.PipeTable))
         Next
-        For Each libtable In Products.Manager.Instance.GetCachedLibrary(Categories.HeatingPipes, LibraryType.User, _Units).Tables
+        For Each libtable In VelmeMex.Products.Manager.Instance.GetCachedLibrary(Categories.HeatingPipes, LibraryType.User, _Units).Tables
             TubesTables.Add(CType(libtable, Piping.Products.PipeTable))
         Next
 
@@ -1051,7 +1051,7 @@ Public Class pnlLibFloorHeatingSystems
     Private ReadOnly Property TubeModel(ByVal guid As String) As Piping.Products.PipeModel
         Get
             For Each tbl In TubesTables
-                Dim mdl As Products.Model = tbl.Models.GetItem(Function(item) item.guid.ToString.ToLower(Globalization.CultureInfo.InvariantCulture) = guid.ToLower(Globalization.CultureInfo.InvariantCulture))
+                Dim mdl As VelmeMex.Products.Model = tbl.Models.GetItem(Function(item) item.guid.ToString.ToLower(Globalization.CultureInfo.InvariantCulture) = guid.ToLower(Globalization.CultureInfo.InvariantCulture))
                 If mdl IsNot Nothing Then Return CType(mdl, Piping.Products.PipeModel)
             Next
             Return Nothing

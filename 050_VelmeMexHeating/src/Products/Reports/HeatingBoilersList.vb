@@ -97,17 +97,17 @@ Public Class HeatingBoilersList
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
             .Cell_ActiveBackColor = Nothing
 
-            .AddCell(_Strings.LocalizedString("Manufacturer"), BackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("Manufacturer"), cBackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.ManufacturerName)
-            .AddCell(_Strings.LocalizedString("Family"), BackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("Family"), cBackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.Name)
 
-            .AddCell("", BackColor:=Document.ReportTableHeaderColor)
+            .AddCell("", cBackColor:=Document.ReportTableHeaderColor)
             .AddCell("")
-            .AddCell("", BackColor:=Document.ReportTableHeaderColor)
+            .AddCell("", cBackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.Standards)
 
-            .AddCell(_Strings.LocalizedString("Notes"), BackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("Notes"), cBackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.Notes)
         End With
         Return oTable
@@ -122,7 +122,7 @@ Public Class HeatingBoilersList
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
             .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
-            .AddCell(_Strings.LocalizedString("IndicativePhoto"), BackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("IndicativePhoto"), cBackColor:=Document.ReportTableHeaderColor)
             ' The image is drawn at half the printable width.
             .AddCell(New Table.Cell(New Image(Family.ImageBitmap, PageNetWidth * 0.5),
                                     HorizontalAlignment:=Style.HorizontalAlignments.Center))
@@ -138,7 +138,7 @@ Public Class HeatingBoilersList
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
             .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
-            .AddCell(_Strings.LocalizedString("DimensionDrawing"), BackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("DimensionDrawing"), cBackColor:=Document.ReportTableHeaderColor)
             .AddCell(New Table.Cell(New Image(Family.DimensionDrawingBitmap, PageNetWidth * 0.5),
                                     HorizontalAlignment:=Style.HorizontalAlignments.Center))
         End With
@@ -188,7 +188,7 @@ Public Class HeatingBoilersList
                 ' The row number is the 1-based position in Models. If the same model appears
                 ' twice, IndexOf returns its first position, so both rows get the same number.
                 .AddCell(Family.Models.IndexOf(m) + 1)
-                .AddCell(m.Name, HorizontalAlignment:=Style.HorizontalAlignments.Right)
+                .AddCell(m.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Right)
                 ' N0, N1 and N2 round to 0, 1 and 2 decimals and use the current culture's
                 ' separators.
                 .AddCells({$"{m.Qmin:N2}",

@@ -87,7 +87,7 @@ Namespace Products.Reports
         End Sub
 
         Private Function GetHeaderTable(f As ManifoldTable) As Table
-            Dim t As New Table(PageNetWidth, 25, 75)
+            Dim t As New Table(PageNetWidth, New Single() {25, 75})
             With t
                 .Cell_ActiveStyle = _Doc.GetStyle("SmallLabel")
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
@@ -181,7 +181,7 @@ Namespace Products.Reports
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
                 .AddCell(_Strings.LocalizedString("IndicativePhoto"), Nothing, Document.ReportTableHeaderColor)
-                .AddCell(New VelmeMex.Documents.Table.Cell(New Image(family.ImageBitmap, CSng(PageNetWidth * 0.5)), horiz_align:=Style.HorizontalAlignments.Center, vert_align:=Style.VerticalAlignments.CellContents))
+                .AddCell(New VelmeMex.Documents.Table.Cell(New Image(family.ImageBitmap, CSng(PageNetWidth * 0.5)), aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.CellContents))
             End With
 
 
@@ -199,7 +199,7 @@ Namespace Products.Reports
 
 
                 .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Document.ReportTableHeaderColor)
-                .AddCell(New VelmeMex.Documents.Table.Cell(New Image(f.DimensionDrawingBitmap, CSng(PageNetWidth * 0.3)), horiz_align:=Style.HorizontalAlignments.Center, vert_align:=Style.VerticalAlignments.CellContents))
+                .AddCell(New VelmeMex.Documents.Table.Cell(New Image(f.DimensionDrawingBitmap, CSng(PageNetWidth * 0.3)), aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.CellContents))
 
             End With
 
@@ -218,7 +218,7 @@ Namespace Products.Reports
 
 
                 .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Document.ReportTableHeaderColor)
-                .AddCell(New VelmeMex.Documents.Table.Cell(New Image(f.DimensionDrawingBitmap, CSng(PageNetWidth * 0.5)), horiz_align:=Style.HorizontalAlignments.Center, vert_align:=Style.VerticalAlignments.CellContents))
+                .AddCell(New VelmeMex.Documents.Table.Cell(New Image(f.DimensionDrawingBitmap, CSng(PageNetWidth * 0.5)), aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.CellContents))
 
             End With
 
@@ -227,7 +227,7 @@ Namespace Products.Reports
         End Function
 
         Private Function GetModelsTable(f As ManifoldTable) As Table
-            Dim t As Table = New Table(PageNetWidth, 4, 15, 15, 10, 15, 13, 15, 13)
+            Dim t As Table = New Table(PageNetWidth, New Single() {4, 15, 15, 10, 15, 13, 15, 13})
 
             With t
                 .KeepTogether = True
@@ -236,13 +236,13 @@ Namespace Products.Reports
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
 
-                .AddCell(_Strings.LocalizedString("Models"), colspans:=4)
-                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} A", colspans:=2)
-                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} B", colspans:=2)
+                .AddCell(_Strings.LocalizedString("Models"), nColumnSpan:=4)
+                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} A", nColumnSpan:=2)
+                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} B", nColumnSpan:=2)
 
 
                 .Cell_ActiveStyle = _Doc.GetStyle("ExtraSmallValue")
-                .AddCells(_Strings.LocalizedString("No"), _Strings.LocalizedString("Model"), _Strings.LocalizedString("CatalogueNo"), _Strings.LocalizedString("Ports"), _Strings.LocalizedString("Standard"), "DN", _Strings.LocalizedString("Standard"), "DN")
+                .AddCells({_Strings.LocalizedString("No"), _Strings.LocalizedString("Model"), _Strings.LocalizedString("CatalogueNo"), _Strings.LocalizedString("Ports"), _Strings.LocalizedString("Standard"), "DN", _Strings.LocalizedString("Standard"), "DN"})
                 .Cell_ActiveBackColor = Nothing
 
                 For Each m As ManifoldModel In f.Models
@@ -263,7 +263,7 @@ Namespace Products.Reports
         End Function
 
         Private Function GetConnectionPortsTable(f As ManifoldTable) As Table
-            Dim t As Table = New Table(PageNetWidth, 4, 20, 6, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5)
+            Dim t As Table = New Table(PageNetWidth, New Single() {4, 20, 6, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5, 5})
 
             With t
 
@@ -272,10 +272,10 @@ Namespace Products.Reports
                 .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
-                .AddCell(_Strings.LocalizedString("Models"), colspans:=3)
-                .AddCell($"{_Strings.LocalizedString("Dimensions")}  (mm)", colspans:=14)
+                .AddCell(_Strings.LocalizedString("Models"), nColumnSpan:=3)
+                .AddCell($"{_Strings.LocalizedString("Dimensions")}  (mm)", nColumnSpan:=14)
                 .Cell_ActiveStyle = _Doc.GetStyle("ExtraSmallValue")
-                .AddCells(_Strings.LocalizedString("No"), _Strings.LocalizedString("Model"), _Strings.LocalizedString("Ports"), "L0", "L1", "L2", "L3", "L4", "L5", "L6", "L7", "L8", "L9", "L10", "L11", "L12", "L13")
+                .AddCells({_Strings.LocalizedString("No"), _Strings.LocalizedString("Model"), _Strings.LocalizedString("Ports"), "L0", "L1", "L2", "L3", "L4", "L5", "L6", "L7", "L8", "L9", "L10", "L11", "L12", "L13"})
                 .Cell_ActiveBackColor = Nothing
 
                 For Each m As ManifoldModel In f.Models

@@ -43,7 +43,7 @@ Namespace Tools.PipeToolHandlers
       Dim angleRadian As Double = Angle.DToR(pipeTool.Angle)
       Dim dist As Double = pipeTool.PipesDistance / 2
       ' PipesDistance is treated as meters. For example, 0.2 m gives dist 0.1 m, about 0.328 ft.
-      If pipeTool.Building.LengthUnit = Units.LengthUnit.Feet Then dist = Units.UnitConverter.Convert(dist, Units.LengthUnit.Meters, Units.LengthUnit.Feet)
+      If pipeTool.Building.LengthUnit = Units.Length.feet Then dist = Units.UnitConverter.Convert(dist, Units.Length.meter, Units.Length.feet)
       Dim end1AdditionalConnectPoint As Geometry.Point = Nothing
       If pt.WallLine IsNot Nothing Then
         ' With AutoRotate, the column pair turns with the snapped wall line.
