@@ -72,7 +72,7 @@ Public Class Table : Inherits Element : Implements IVerifiable
     ''' </summary>
     ''' <param name="nWidth">Το πλάτος του πίνακα σε cm</param>
     ''' <param name="columnWidthPercents">Τα πλάτη των στηλών ως ποσοστά του πλάτους του πίνακα.</param>
-    Public Sub New(ByVal nWidth As Single, ByVal columnWidthPercents As Single())
+    Public Sub New(ByVal nWidth As Single, ByVal ParamArray columnWidthPercents As Single())
         ColumnWidths = New List(Of Single)
         Width = nWidth
 
@@ -356,11 +356,11 @@ Public Class Table : Inherits Element : Implements IVerifiable
     ''' Προσθέτει ένα νέο κελί στον πίνακα, με δοσμένο οριζόντιο προσανατολισμό.
     ''' </summary>
     ''' <param name="cellTable">Το στοιχείο για το οποίο θα δημιουργηθεί Νέο Κελί</param> 
-    Public Function AddCell(ByVal cellTable As Table, Optional ByVal Style As Style = Nothing, Optional ByVal cBackColor As System.Drawing.Color = Nothing, Optional ByVal aHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Undefined, Optional ByVal aVerticalAlignment As Style.VerticalAlignments = Style.VerticalAlignments.Top, Optional ByVal nColumnSpan As Integer = 1, Optional ByVal nRowSpan As Integer = 1, Optional ByVal nBorderTop As Single = 0.02, Optional ByVal nBorderBottom As Single = 0.02, Optional ByVal nBorderLeft As Single = 0.02, Optional ByVal nBorderRight As Single = 0.02, Optional ByVal nPaddingTop As Single = 0.05, Optional ByVal nPaddingBottom As Single = 0.05, Optional ByVal nPaddingLeft As Single = 0.05, Optional ByVal nPaddingRight As Single = 0.05) As Cell
+    Public Function AddCell(ByVal cellTable As Table, Optional ByVal Style As Style = Nothing, Optional ByVal backcolor As System.Drawing.Color = Nothing, Optional ByVal aHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Undefined, Optional ByVal aVerticalAlignment As Style.VerticalAlignments = Style.VerticalAlignments.Top, Optional ByVal colspan As Integer = 1, Optional ByVal rowspan As Integer = 1, Optional ByVal nBorderTop As Single = 0.02, Optional ByVal nBorderBottom As Single = 0.02, Optional ByVal nBorderLeft As Single = 0.02, Optional ByVal nBorderRight As Single = 0.02, Optional ByVal nPaddingTop As Single = 0.05, Optional ByVal nPaddingBottom As Single = 0.05, Optional ByVal nPaddingLeft As Single = 0.05, Optional ByVal nPaddingRight As Single = 0.05) As Cell
 
         ' The nested table becomes the cell's content, and the cell then goes through the same
         ' row filling as any other cell.
-        Dim c As New Cell(cellTable, Nothing, aHorizontalAlignment, aVerticalAlignment, nColumnSpan, nRowSpan, nBorderTop, nBorderBottom, nBorderLeft, nBorderRight, nPaddingTop, nPaddingBottom, nPaddingLeft, nPaddingRight)
+        Dim c As New Cell(cellTable, Nothing, aHorizontalAlignment, aVerticalAlignment, colspan, rowspan, nBorderTop, nBorderBottom, nBorderLeft, nBorderRight, nPaddingTop, nPaddingBottom, nPaddingLeft, nPaddingRight)
         AddCell(c)
         Return c
 
@@ -396,16 +396,16 @@ Public Class Table : Inherits Element : Implements IVerifiable
     ''' Προσθέτει ένα νέο κελί στον πίνακα, με δοσμένο χρώμα και οριζόντιο προσανατολισμό.
     ''' </summary>
     ''' <param name="text">Το περιεχόμενο</param>   
-    Public Function AddCell(ByVal text As String, Optional ByVal style As Style = Nothing, Optional ByVal cBackColor As System.Drawing.Color = Nothing, Optional ByVal aHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Undefined, Optional ByVal aVerticalAlignment As Style.VerticalAlignments = Style.VerticalAlignments.Top, Optional ByVal nColumnSpan As Integer = 1, Optional ByVal nRowSpan As Integer = 1, Optional ByVal nBorderTop As Single = 0.02, Optional ByVal nBorderBottom As Single = 0.02, Optional ByVal nBorderLeft As Single = 0.02, Optional ByVal nBorderRight As Single = 0.02, Optional ByVal nPaddingTop As Single = 0.05, Optional ByVal nPaddingBottom As Single = 0.05, Optional ByVal nPaddingLeft As Single = 0.05, Optional ByVal nPaddingRight As Single = 0.05, Optional nTextOrientation As Cell.TextOrientations = Cell.TextOrientations.Horizontal, Optional nFixedHeight As Single = -1) As Cell
+    Public Function AddCell(ByVal text As String, Optional ByVal style As Style = Nothing, Optional ByVal backcolor As System.Drawing.Color = Nothing, Optional ByVal aHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Undefined, Optional ByVal aVerticalAlignment As Style.VerticalAlignments = Style.VerticalAlignments.Top, Optional ByVal colspan As Integer = 1, Optional ByVal rowspan As Integer = 1, Optional ByVal nBorderTop As Single = 0.02, Optional ByVal nBorderBottom As Single = 0.02, Optional ByVal nBorderLeft As Single = 0.02, Optional ByVal nBorderRight As Single = 0.02, Optional ByVal nPaddingTop As Single = 0.05, Optional ByVal nPaddingBottom As Single = 0.05, Optional ByVal nPaddingLeft As Single = 0.05, Optional ByVal nPaddingRight As Single = 0.05, Optional nTextOrientation As Cell.TextOrientations = Cell.TextOrientations.Horizontal, Optional nFixedHeight As Single = -1) As Cell
 
         ' A colour equal to the default Color value counts as not given. If
         ' Cell_ActiveBackColor is also the default, the Cell constructor turns it white.
         If style Is Nothing Then style = Cell_ActiveStyle
-        If cBackColor = Nothing Then cBackColor = Cell_ActiveBackColor
+        If backcolor = Nothing Then backcolor = Cell_ActiveBackColor
         If aHorizontalAlignment = Style.HorizontalAlignments.Undefined Then aHorizontalAlignment = Cell_ActiveHorizontalAlignment
 
 
-        Dim c As New Cell(text, style, cBackColor, aHorizontalAlignment, aVerticalAlignment, nColumnSpan, nRowSpan, nBorderTop, nBorderBottom, nBorderLeft, nBorderRight, nPaddingTop, nPaddingBottom, nPaddingLeft, nPaddingRight)
+        Dim c As New Cell(text, style, backcolor, aHorizontalAlignment, aVerticalAlignment, colspan, rowspan, nBorderTop, nBorderBottom, nBorderLeft, nBorderRight, nPaddingTop, nPaddingBottom, nPaddingLeft, nPaddingRight)
         ' -1 means FixedHeight stays at its default of 0.
         If nFixedHeight <> -1 Then c.FixedHeight = nFixedHeight
         c.TextOrientation = nTextOrientation
@@ -450,6 +450,13 @@ Public Class Table : Inherits Element : Implements IVerifiable
         Return result
 
     End Function
+    ''' <summary>
+    ''' Adds a cell for each text, in order (see AddCells with an array of texts).
+    ''' </summary>
+    Public Function AddCells(ByVal text1 As String, ByVal text2 As String, ByVal ParamArray moreTexts As String()) As List(Of Cell)
+        Return AddCells({text1, text2}.Concat(If(moreTexts, New String() {})).ToArray())
+    End Function
+
     ''' <summary>
     ''' Adds one new cell per content element and returns the created cell objects in a list.
     ''' </summary>

@@ -21,6 +21,8 @@ Public Enum IDs
     Timologisi = 34
     Ducted_Fan_Coil_Units = 35
     BERSessionSystem = 36
+    ''' <summary>The gas boilers edition, whose boilers show only their water ports.</summary>
+    Garrezo = 37
 End Enum
 
 ''' <summary>

@@ -763,6 +763,8 @@ Public Class Units
 					baseValue = nValue * 3.6
 				Case AirFlowRate.m3_per_hour
 					baseValue = nValue
+				Case AirFlowRate.m3_per_s
+					baseValue = nValue * 3600
 			End Select
 			Select Case ToUnit
 				Case AirFlowRate.CFM
@@ -771,6 +773,8 @@ Public Class Units
 					result = baseValue / 3.6
 				Case AirFlowRate.m3_per_hour
 					result = baseValue
+				Case AirFlowRate.m3_per_s
+					result = baseValue / 3600
 			End Select
 			Return result
 		End Function
@@ -1978,7 +1982,11 @@ Public Class Units
 		m3_per_hour = Categories.AirFlowRate + 1
 		liters_per_s
 		CFM
+		''' <summary>Cubic metres per second, the SI unit the psychrometric calculations take.</summary>
+		m3_per_s
 	End Enum
+	''' <summary>The unit code of cubic metres per second of air.</summary>
+	Public Const m3_s As Integer = AirFlowRate.m3_per_s
 	Public Enum Currency
 		Euro = Categories.Currency + 1
 		Drachmas
@@ -2035,6 +2043,20 @@ Public Class Units
 	Public Enum Measures
 		Length = Global.VelmeMex.Units.Length.meter
 		WaterFlowRate = Global.VelmeMex.Units.WaterFlowRate.m3_per_hour
+	End Enum
+	''' <summary>
+	''' The units the piping calculations keep and compute their values in, by the value's name: flow
+	''' in m³/h (a circuit's in l/h), velocity in m/s, pipe pressure drop in mmWS/m, length in m,
+	''' temperature in °C, heat load in W. Converting from these gives the value in a view unit.
+	''' </summary>
+	Public Enum ViewUnit
+		WaterFlowRate = Global.VelmeMex.Units.WaterFlowRate.m3_per_hour
+		CircuitWaterFlowRate = Global.VelmeMex.Units.CircuitWaterFlowRate.liters_per_hour
+		WaterVelocity = Global.VelmeMex.Units.Velocity.Meters_per_second
+		WaterPressureDrop = Global.VelmeMex.Units.FrictionLoss.mmWS_per_m
+		Length = Global.VelmeMex.Units.Length.meter
+		Temperature = Global.VelmeMex.Units.Temperature.CelsiusDegrees
+		HeatLoad = Global.VelmeMex.Units.Power.Watt
 	End Enum
 	''' <summary>
 	''' The length units by use: lengths in metres, small lengths (dimensions) in millimetres.

@@ -136,12 +136,12 @@ Public Class GasBoilerTable
     ''' </summary>
     Public Overrides ReadOnly Property ModelHiddenColumnsIfRowsAreZero As List(Of String)
         Get
-            Return New List(Of String) From {NameOf(Q_50_30_min),
-                                             NameOf(Q_50_30_max),
-                                             NameOf(Q_40_30_min),
-                                             NameOf(Q_40_30_max),
-                                             NameOf(Q_DHWmin),
-                                             NameOf(Q_DHWmax)}
+            Return New List(Of String) From {NameOf(GasBoilerModel.Q_50_30_min),
+                                             NameOf(GasBoilerModel.Q_50_30_max),
+                                             NameOf(GasBoilerModel.Q_40_30_min),
+                                             NameOf(GasBoilerModel.Q_40_30_max),
+                                             NameOf(GasBoilerModel.Q_DHWmin),
+                                             NameOf(GasBoilerModel.Q_DHWmax)}
         End Get
     End Property
 
@@ -160,103 +160,103 @@ Public Class GasBoilerTable
                 ' "PortN.Member" by hand. In this list DNViewValue and ThreadType come before
                 ' DNViewUnits. In the group lists below DNViewUnits comes first.
                 res.InsertRange(3, {NameOf(Name),
-                                              NameOf(EnergyLabel_Heating),
-                                              NameOf(EnergyLabel_DHW),
-                                              NameOf(Efficiency),
-                                              NameOf(Q_80_60_min),
-                                              NameOf(Q_80_60_max),
-                                              NameOf(Q_50_30_min),
-                                              NameOf(Q_50_30_max),
-                                              NameOf(Q_40_30_min),
-                                              NameOf(Q_40_30_max),
-                                              NameOf(Q_DHWmin),
-                                              NameOf(Q_DHWmax),
-                                              NameOf(Height),
-                                              NameOf(Length),
-                                              NameOf(Depth),
-                                              NameOf(KG),
-                                              NameOf(WATER_LT),
-                                              NameOf(PHASES),
-                                              NameOf(VOLTAGE),
-                                              NameOf(FREQUENCY),
-                                              NameOf(POWER),
-                                              (NameOf(Port1) & "." & NameOf(Port1.Side)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.X)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.Y)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.Z)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.DNViewValue)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.ThreadType)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.DNViewUnits)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.Side)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.X)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.Y)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.Z)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.DNViewValue)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.ThreadType)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.DNViewUnits)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.Side)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.X)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.Y)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.Z)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.DNViewValue)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.ThreadType)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.DNViewUnits)),
-                                              (NameOf(Port4) & "." & NameOf(Port4.Side)),
-                                              (NameOf(Port4) & "." & NameOf(Port4.X)),
-                                              (NameOf(Port4) & "." & NameOf(Port4.Y)),
-                                              (NameOf(Port4) & "." & NameOf(Port4.Z)),
-                                              (NameOf(Port4) & "." & NameOf(Port4.DNViewValue)),
-                                              (NameOf(Port4) & "." & NameOf(Port4.ThreadType)),
-                                              (NameOf(Port4) & "." & NameOf(Port4.DNViewUnits)),
-                                              (NameOf(Port5) & "." & NameOf(Port5.Side)),
-                                              (NameOf(Port5) & "." & NameOf(Port5.X)),
-                                              (NameOf(Port5) & "." & NameOf(Port5.Y)),
-                                              (NameOf(Port5) & "." & NameOf(Port5.Z)),
-                                              (NameOf(Port5) & "." & NameOf(Port5.DNViewValue)),
-                                              (NameOf(Port5) & "." & NameOf(Port5.ThreadType)),
-                                              (NameOf(Port5) & "." & NameOf(Port5.DNViewUnits))})
+                                              NameOf(GasBoilerModel.EnergyLabel_Heating),
+                                              NameOf(GasBoilerModel.EnergyLabel_DHW),
+                                              NameOf(GasBoilerModel.Efficiency),
+                                              NameOf(GasBoilerModel.Q_80_60_min),
+                                              NameOf(GasBoilerModel.Q_80_60_max),
+                                              NameOf(GasBoilerModel.Q_50_30_min),
+                                              NameOf(GasBoilerModel.Q_50_30_max),
+                                              NameOf(GasBoilerModel.Q_40_30_min),
+                                              NameOf(GasBoilerModel.Q_40_30_max),
+                                              NameOf(GasBoilerModel.Q_DHWmin),
+                                              NameOf(GasBoilerModel.Q_DHWmax),
+                                              NameOf(GasBoilerModel.Height),
+                                              NameOf(GasBoilerModel.Length),
+                                              NameOf(GasBoilerModel.Depth),
+                                              NameOf(GasBoilerModel.KG),
+                                              NameOf(GasBoilerModel.WATER_LT),
+                                              NameOf(GasBoilerModel.PHASES),
+                                              NameOf(GasBoilerModel.VOLTAGE),
+                                              NameOf(GasBoilerModel.FREQUENCY),
+                                              NameOf(GasBoilerModel.POWER),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.DNViewUnits)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.DNViewUnits)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.DNViewUnits)),
+                                              (NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.DNViewUnits)),
+                                              (NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.DNViewUnits))})
             Else
                 ' The non-combi list has no DHW label, no DHW power and no port 4 or 5 fields.
                 ' Ports 1 to 3 appear with the same seven fields as in the combi list.
                 res.InsertRange(3, {NameOf(Name),
-                                              NameOf(EnergyLabel_Heating),
-                                              NameOf(Efficiency),
-                                              NameOf(Q_80_60_min),
-                                              NameOf(Q_80_60_max),
-                                              NameOf(Q_50_30_min),
-                                              NameOf(Q_50_30_max),
-                                              NameOf(Q_40_30_min),
-                                              NameOf(Q_40_30_max),
-                                              NameOf(Height),
-                                              NameOf(Length),
-                                              NameOf(Depth),
-                                              NameOf(KG),
-                                              NameOf(WATER_LT),
-                                              NameOf(PHASES),
-                                              NameOf(VOLTAGE),
-                                              NameOf(FREQUENCY),
-                                              NameOf(POWER),
-                                              (NameOf(Port1) & "." & NameOf(Port1.Side)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.X)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.Y)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.Z)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.DNViewValue)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.ThreadType)),
-                                              (NameOf(Port1) & "." & NameOf(Port1.DNViewUnits)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.Side)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.X)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.Y)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.Z)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.DNViewValue)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.ThreadType)),
-                                              (NameOf(Port2) & "." & NameOf(Port2.DNViewUnits)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.Side)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.X)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.Y)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.Z)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.DNViewValue)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.ThreadType)),
-                                              (NameOf(Port3) & "." & NameOf(Port3.DNViewUnits))})
+                                              NameOf(GasBoilerModel.EnergyLabel_Heating),
+                                              NameOf(GasBoilerModel.Efficiency),
+                                              NameOf(GasBoilerModel.Q_80_60_min),
+                                              NameOf(GasBoilerModel.Q_80_60_max),
+                                              NameOf(GasBoilerModel.Q_50_30_min),
+                                              NameOf(GasBoilerModel.Q_50_30_max),
+                                              NameOf(GasBoilerModel.Q_40_30_min),
+                                              NameOf(GasBoilerModel.Q_40_30_max),
+                                              NameOf(GasBoilerModel.Height),
+                                              NameOf(GasBoilerModel.Length),
+                                              NameOf(GasBoilerModel.Depth),
+                                              NameOf(GasBoilerModel.KG),
+                                              NameOf(GasBoilerModel.WATER_LT),
+                                              NameOf(GasBoilerModel.PHASES),
+                                              NameOf(GasBoilerModel.VOLTAGE),
+                                              NameOf(GasBoilerModel.FREQUENCY),
+                                              NameOf(GasBoilerModel.POWER),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.DNViewUnits)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.DNViewUnits)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Side)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.X)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Y)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Z)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.DNViewValue)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.ThreadType)),
+                                              (NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.DNViewUnits))})
             End If
             Return res
         End Get
@@ -272,90 +272,90 @@ Public Class GasBoilerTable
 
             ' Only this caption key comes from NameOf. The keys below are string literals, so
             ' the compiler does not check them when names change.
-            res.Add(New Triple(Of String, String(), Color)(NameOf(Me.GridGroupModels), {NameOf(Name),
-                                                                                        NameOf(CatalogueNo),
-                                                                                        NameOf(ProductDataSheet),
-                                                                                        NameOf(UNBOUND_PDFButton),
-                                                                                        NameOf(UNBOUND_GSearch)}, Color.Azure))
+            res.Add(New Triple(Of String, String(), Color)(GridGroups.GridGroupModels, {NameOf(GasBoilerModel.Name),
+                                                                                        NameOf(GasBoilerModel.CatalogueNo),
+                                                                                        NameOf(GasBoilerModel.ProductDataSheet),
+                                                                                        "UNBOUND_PDFButton",
+                                                                                        "UNBOUND_GSearch"}, Color.Azure))
 
 
             ' The energy label group depends on CondensingBoiler, while ModelVisibleProperties
             ' above depends only on CombiBoiler. This group always includes EnergyLabel_DHW,
             ' whichever way CombiBoiler is set.
-            If Me.CondensingBoiler Then res.Add(New Triple(Of String, String(), Color)("GridGroupEnergyLabels", {NameOf(EnergyLabel_Heating),
-                                                                                                                 NameOf(EnergyLabel_DHW),
-                                                                                                                 NameOf(Efficiency)}, Color.Yellow))
+            If Me.CondensingBoiler Then res.Add(New Triple(Of String, String(), Color)("GridGroupEnergyLabels", {NameOf(GasBoilerModel.EnergyLabel_Heating),
+                                                                                                                 NameOf(GasBoilerModel.EnergyLabel_DHW),
+                                                                                                                 NameOf(GasBoilerModel.Efficiency)}, Color.Yellow))
 
-            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingPower_80_60", {NameOf(Q_80_60_min),
-                                                                                           NameOf(Q_80_60_max)}, Color.MistyRose))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingPower_80_60", {NameOf(GasBoilerModel.Q_80_60_min),
+                                                                                           NameOf(GasBoilerModel.Q_80_60_max)}, Color.MistyRose))
             ' The 50/30 and 40/30 groups share PeachPuff.
-            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingPower_50_30", {NameOf(Q_50_30_min),
-                                                                                           NameOf(Q_50_30_max)}, Color.PeachPuff))
-            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingPower_40_30", {NameOf(Q_40_30_min),
-                                                                                           NameOf(Q_40_30_max)}, Color.PeachPuff))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingPower_50_30", {NameOf(GasBoilerModel.Q_50_30_min),
+                                                                                           NameOf(GasBoilerModel.Q_50_30_max)}, Color.PeachPuff))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingPower_40_30", {NameOf(GasBoilerModel.Q_40_30_min),
+                                                                                           NameOf(GasBoilerModel.Q_40_30_max)}, Color.PeachPuff))
 
             ' The DHW power group exists only for combi boilers, which matches the DHW power
             ' pair in the combi list above.
-            If Me.CombiBoiler Then res.Add(New Triple(Of String, String(), Color)("GridGroupDHWPower", {NameOf(Q_DHWmin),
-                                                                                                       NameOf(Q_DHWmax)}, Color.YellowGreen))
+            If Me.CombiBoiler Then res.Add(New Triple(Of String, String(), Color)("GridGroupDHWPower", {NameOf(GasBoilerModel.Q_DHWmin),
+                                                                                                       NameOf(GasBoilerModel.Q_DHWmax)}, Color.YellowGreen))
 
             ' Dimensions and electrical groups share AntiqueWhite.
-            res.Add(New Triple(Of String, String(), Color)("GridGroupDimensions", {NameOf(Height),
-                                                                                   NameOf(Length),
-                                                                                   NameOf(Depth),
-                                                                                   NameOf(kg),
-                                                                                   NameOf(WATER_LT)}, Color.AntiqueWhite))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupDimensions", {NameOf(GasBoilerModel.Height),
+                                                                                   NameOf(GasBoilerModel.Length),
+                                                                                   NameOf(GasBoilerModel.Depth),
+                                                                                   NameOf(GasBoilerModel.kg),
+                                                                                   NameOf(GasBoilerModel.WATER_LT)}, Color.AntiqueWhite))
 
-            res.Add(New Triple(Of String, String(), Color)("GridGroupElectrical", {NameOf(PHASES),
-                                                                                          NameOf(VOLTAGE),
-                                                                                          NameOf(FREQUENCY),
-                                                                                          NameOf(POWER)}, Color.AntiqueWhite))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupElectrical", {NameOf(GasBoilerModel.PHASES),
+                                                                                          NameOf(GasBoilerModel.VOLTAGE),
+                                                                                          NameOf(GasBoilerModel.FREQUENCY),
+                                                                                          NameOf(GasBoilerModel.POWER)}, Color.AntiqueWhite))
 
             ' Port1 is shown as heating return, Port2 as heating flow and Port3 as gas inlet.
             ' Moving a port to another group changes only its caption and colour, not the port
             ' itself.
-            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingReturn", {NameOf(Port1) & "." & NameOf(Port1.Side),
-                                                                                      NameOf(Port1) & "." & NameOf(Port1.X),
-                                                                                      NameOf(Port1) & "." & NameOf(Port1.Y),
-                                                                                      NameOf(Port1) & "." & NameOf(Port1.Z),
-                                                                                      NameOf(Port1) & "." & NameOf(Port1.DNViewUnits),
-                                                                                      NameOf(Port1) & "." & NameOf(Port1.DNViewValue),
-                                                                                      NameOf(Port1) & "." & NameOf(Port1.ThreadType)}, Color.PaleTurquoise))
-            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingFlow", {NameOf(Port2) & "." & NameOf(Port2.Side),
-                                                                                    NameOf(Port2) & "." & NameOf(Port2.X),
-                                                                                    NameOf(Port2) & "." & NameOf(Port2.Y),
-                                                                                    NameOf(Port2) & "." & NameOf(Port2.Z),
-                                                                                    NameOf(Port2) & "." & NameOf(Port2.DNViewUnits),
-                                                                                    NameOf(Port2) & "." & NameOf(Port2.DNViewValue),
-                                                                                    NameOf(Port2) & "." & NameOf(Port2.ThreadType)}, Color.Pink))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingReturn", {NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Side),
+                                                                                      NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.X),
+                                                                                      NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Y),
+                                                                                      NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.Z),
+                                                                                      NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.DNViewUnits),
+                                                                                      NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.DNViewValue),
+                                                                                      NameOf(GasBoilerModel.Port1) & "." & NameOf(ModelConnection.ThreadType)}, Color.PaleTurquoise))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupHeatingFlow", {NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Side),
+                                                                                    NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.X),
+                                                                                    NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Y),
+                                                                                    NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.Z),
+                                                                                    NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.DNViewUnits),
+                                                                                    NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.DNViewValue),
+                                                                                    NameOf(GasBoilerModel.Port2) & "." & NameOf(ModelConnection.ThreadType)}, Color.Pink))
             ' The gas inlet group uses Yellow, the same colour as the energy label group.
-            res.Add(New Triple(Of String, String(), Color)("GridGroupGasInlet", {NameOf(Port3) & "." & NameOf(Port3.Side),
-                                                                                    NameOf(Port3) & "." & NameOf(Port3.X),
-                                                                                    NameOf(Port3) & "." & NameOf(Port3.Y),
-                                                                                    NameOf(Port3) & "." & NameOf(Port3.Z),
-                                                                                    NameOf(Port3) & "." & NameOf(Port3.DNViewUnits),
-                                                                                    NameOf(Port3) & "." & NameOf(Port3.DNViewValue),
-                                                                                    NameOf(Port3) & "." & NameOf(Port3.ThreadType)}, Color.Yellow))
+            res.Add(New Triple(Of String, String(), Color)("GridGroupGasInlet", {NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Side),
+                                                                                    NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.X),
+                                                                                    NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Y),
+                                                                                    NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.Z),
+                                                                                    NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.DNViewUnits),
+                                                                                    NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.DNViewValue),
+                                                                                    NameOf(GasBoilerModel.Port3) & "." & NameOf(ModelConnection.ThreadType)}, Color.Yellow))
 
             ' The port 4 (cold water) and port 5 (domestic hot water) groups exist only for
             ' combi boilers, which matches the port fields in the combi list above.
             ' ConnectionProperties still lists all five ports either way.
             If Me.CombiBoiler Then
-                res.Add(New Triple(Of String, String(), Color)("GridGroupColdWater", {NameOf(Port4) & "." & NameOf(Port4.Side),
-                                                                                    NameOf(Port4) & "." & NameOf(Port4.X),
-                                                                                    NameOf(Port4) & "." & NameOf(Port4.Y),
-                                                                                    NameOf(Port4) & "." & NameOf(Port4.Z),
-                                                                                    NameOf(Port4) & "." & NameOf(Port4.DNViewUnits),
-                                                                                    NameOf(Port4) & "." & NameOf(Port4.DNViewValue),
-                                                                                    NameOf(Port4) & "." & NameOf(Port4.ThreadType)}, Color.PaleGreen))
+                res.Add(New Triple(Of String, String(), Color)("GridGroupColdWater", {NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.Side),
+                                                                                    NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.X),
+                                                                                    NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.Y),
+                                                                                    NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.Z),
+                                                                                    NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.DNViewUnits),
+                                                                                    NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.DNViewValue),
+                                                                                    NameOf(GasBoilerModel.Port4) & "." & NameOf(ModelConnection.ThreadType)}, Color.PaleGreen))
 
-                res.Add(New Triple(Of String, String(), Color)("GridGroupDomesticHotWater", {NameOf(Port5) & "." & NameOf(Port5.Side),
-                                                    NameOf(Port5) & "." & NameOf(Port5.X),
-                                                    NameOf(Port5) & "." & NameOf(Port5.Y),
-                                                    NameOf(Port5) & "." & NameOf(Port5.Z),
-                                                    NameOf(Port5) & "." & NameOf(Port5.DNViewUnits),
-                                                    NameOf(Port5) & "." & NameOf(Port5.DNViewValue),
-                                                    NameOf(Port5) & "." & NameOf(Port5.ThreadType)}, Color.Orange))
+                res.Add(New Triple(Of String, String(), Color)("GridGroupDomesticHotWater", {NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.Side),
+                                                    NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.X),
+                                                    NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.Y),
+                                                    NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.Z),
+                                                    NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.DNViewUnits),
+                                                    NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.DNViewValue),
+                                                    NameOf(GasBoilerModel.Port5) & "." & NameOf(ModelConnection.ThreadType)}, Color.Orange))
 
             End If
             Return res

@@ -46,7 +46,7 @@ Public Class HeatExchanger
 	''' </summary>
 	Private _Outlet As New ModelConnection(ModelConnection.Sides.Bottom, 250.0#, 110, 15, 8, 1.0#, ModelConnection.TypeOfThread.Rounded)
 
-	Public Property guid() As Guid
+	Public Property guid() As Guid Implements ISerializable.guid
 		Get
 			Return _guid
 		End Get

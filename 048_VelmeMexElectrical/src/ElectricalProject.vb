@@ -535,6 +535,13 @@ Public Class ElectricalProject
 
         End Get
     End Property
+    ''' <summary>The electrical settings, which the building model's electrical parts depend on.</summary>
+    Public ReadOnly Property DomainSpecificData As Object Implements IProjectWithBuilding.DomainSpecificData
+        Get
+            Return Me.ElectricalSettings
+        End Get
+    End Property
+
     Public ReadOnly Property Building As Building Implements IProjectWithBuilding.Building
         Get
             Return _Building
@@ -943,7 +950,7 @@ Public Class ElectricalProject
     End Property
 #End Region
 
-    Public Property Units As Units Implements IProjectWithUnits.Units, IProjectWithClimateData.Units
+    Public Property Units As Units Implements IProjectWithUnits.Units, IProjectWithClimateData.Units, IProjectWithProducts.Units
         Get
             Return _Units
         End Get
@@ -1024,7 +1031,7 @@ Public Class ElectricalProject
     ''' the returned list changes the project. A category outside these eight throws
     ''' KeyNotFoundException.
     ''' </summary>
-    Public Function GetProductTables(category As Categories) As IEnumerable(Of ModelTable)
+    Public Function GetProductTables(category As Categories) As IEnumerable(Of ModelTable) Implements IProjectWithProducts.GetProductTables
         Dim result As New Dictionary(Of Categories, IEnumerable(Of ModelTable))
         result.Add(Categories.Transformers, Transformers)
         result.Add(Categories.DieselGeneratorSets, DieselGeneratorSets)
@@ -1747,7 +1754,7 @@ Public Class ElectricalProject
         Building.ClearAllElements()
     End Sub
 
-    Public Function GetNewFloor(name As String, elevation As Double) As Floor
+    Public Function GetNewFloor(name As String, elevation As Double) As Floor Implements IProjectWithBuilding.GetNewFloor
         Return New Floor(name, elevation, Building)
     End Function
 

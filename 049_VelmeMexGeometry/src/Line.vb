@@ -41,6 +41,8 @@ Public Class Line
         LinexLine = ExtendBoth
         CrossingBoth = NoExtend
         OverLap = NoExtend
+        ''' <summary>Segment against segment: the intersection must lie within both.</summary>
+        Segment_Segment_Sub_LineIntersect = NoExtend
     End Enum
 
     Public Enum FatteningDirection

@@ -194,7 +194,7 @@ Public Class CentralHeating
     ''' <summary>
     ''' All radiator legend flags start on.
     ''' </summary>
-    Readonly _RadiatorLegendAddModelName As New TBoolean(Value:=True, updates:=True)
+    Readonly _RadiatorLegendAddModelName As New TBoolean(Value:=True, serialize:=True)
 
 
     Public Property RadiatorLegendAddModelName As Boolean
@@ -206,7 +206,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _RadiatorLegendAddModelDimensions As New TBoolean(Value:=True, updates:=True)
+    Readonly _RadiatorLegendAddModelDimensions As New TBoolean(Value:=True, serialize:=True)
 
 
     Public Property RadiatorLegendAddModelDimensions As Boolean
@@ -218,7 +218,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _RadiatorLegendAddRatedHeatingCapacity As New TBoolean(Value:=True, updates:=True)
+    Readonly _RadiatorLegendAddRatedHeatingCapacity As New TBoolean(Value:=True, serialize:=True)
 
     Public Property RadiatorLegendAddRatedHeatingCapacity As Boolean
         Get
@@ -229,7 +229,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _RadiatorLegendAddCalculatedHeatingCapacity As New TBoolean(Value:=True, updates:=True)
+    Readonly _RadiatorLegendAddCalculatedHeatingCapacity As New TBoolean(Value:=True, serialize:=True)
 
     Public Property RadiatorLegendAddCalculatedHeatingCapacity As Boolean
         Get
@@ -240,7 +240,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _RadiatorLegendAddWaterFlowRate As New TBoolean(Value:=True, updates:=True)
+    Readonly _RadiatorLegendAddWaterFlowRate As New TBoolean(Value:=True, serialize:=True)
 
     Public Property RadiatorLegendAddWaterFlowRate As Boolean
         Get
@@ -305,7 +305,7 @@ Public Class CentralHeating
     ''' <summary>
     ''' All underfloor legend flags start on.
     ''' </summary>
-    Readonly _UFHLegendAddArea As New TBoolean(Value:=True, updates:=True)
+    Readonly _UFHLegendAddArea As New TBoolean(Value:=True, serialize:=True)
 
     Public Property UFHLegendAddArea As Boolean
         Get
@@ -316,7 +316,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _UFHLegendAddPipeSpacing As New TBoolean(Value:=True, updates:=True)
+    Readonly _UFHLegendAddPipeSpacing As New TBoolean(Value:=True, serialize:=True)
 
     Public Property UFHLegendAddPipeSpacing As Boolean
         Get
@@ -327,7 +327,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _UFHLegendAddWaterFlowRate As New TBoolean(Value:=True, updates:=True)
+    Readonly _UFHLegendAddWaterFlowRate As New TBoolean(Value:=True, serialize:=True)
 
     Public Property UFHLegendAddWaterFlowRate As Boolean
         Get
@@ -338,7 +338,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _UFHLegendAddPipeLength As New TBoolean(Value:=True, updates:=True)
+    Readonly _UFHLegendAddPipeLength As New TBoolean(Value:=True, serialize:=True)
 
     Public Property UFHLegendAddPipeLength As Boolean
         Get
@@ -349,7 +349,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _UFHLegendAddMeanFloorTemperature As New TBoolean(Value:=True, updates:=True)
+    Readonly _UFHLegendAddMeanFloorTemperature As New TBoolean(Value:=True, serialize:=True)
 
     Public Property UFHLegendAddMeanFloorTemperature As Boolean
         Get
@@ -360,7 +360,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _UFHLegendAddHeatOutput As New TBoolean(Value:=True, updates:=True)
+    Readonly _UFHLegendAddHeatOutput As New TBoolean(Value:=True, serialize:=True)
 
     Public Property UFHLegendAddHeatOutput As Boolean
         Get
@@ -371,7 +371,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _UFHLegendAddHeatedAreaUse As New TBoolean(Value:=True, updates:=True)
+    Readonly _UFHLegendAddHeatedAreaUse As New TBoolean(Value:=True, serialize:=True)
 
     Public Property UFHLegendAddHeatedAreaUse As Boolean
         Get
@@ -465,7 +465,7 @@ Public Class CentralHeating
         End Get
     End Property
 
-    Readonly _FCULegendAddModelName As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddModelName As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddModelName As Boolean
         Get
@@ -476,7 +476,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddModelDimensions As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddModelDimensions As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddModelDimensions As Boolean
         Get
@@ -487,7 +487,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddFanVelocity As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddFanVelocity As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddFanVelocity As Boolean
         Get
@@ -501,7 +501,7 @@ Public Class CentralHeating
     ''' <summary>
     ''' Starts off, as do the two spigot flags below; every other fan-coil legend flag starts on.
     ''' </summary>
-    Readonly _FCULegendAddFanAirFlow As New TBoolean(Value:=False, updates:=True)
+    Readonly _FCULegendAddFanAirFlow As New TBoolean(Value:=False, serialize:=True)
 
     Public Property FCULegendAddFanAirFlow As Boolean
         Get
@@ -512,7 +512,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddSpigotsInlet As New TBoolean(Value:=False, updates:=True)
+    Readonly _FCULegendAddSpigotsInlet As New TBoolean(Value:=False, serialize:=True)
 
     Public Property FCULegendAddSpigotsInlet As Boolean
         Get
@@ -523,7 +523,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddSpigotsOutlet As New TBoolean(Value:=False, updates:=True)
+    Readonly _FCULegendAddSpigotsOutlet As New TBoolean(Value:=False, serialize:=True)
 
     Public Property FCULegendAddSpigotsOutlet As Boolean
         Get
@@ -534,7 +534,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddSoundPressure As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddSoundPressure As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddSoundPressure As Boolean
         Get
@@ -545,7 +545,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddRatedHeatingCapacity As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddRatedHeatingCapacity As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddRatedHeatingCapacity As Boolean
         Get
@@ -556,7 +556,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddRatedCoolingTotalCapacity As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddRatedCoolingTotalCapacity As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddRatedCoolingTotalCapacity As Boolean
         Get
@@ -567,7 +567,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddRatedCoolingSensibleCapacity As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddRatedCoolingSensibleCapacity As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddRatedCoolingSensibleCapacity As Boolean
         Get
@@ -578,7 +578,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddWaterFlowRate As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddWaterFlowRate As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddWaterFlowRate As Boolean
         Get
@@ -589,7 +589,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _FCULegendAddWaterPressureDrop As New TBoolean(Value:=True, updates:=True)
+    Readonly _FCULegendAddWaterPressureDrop As New TBoolean(Value:=True, serialize:=True)
 
     Public Property FCULegendAddWaterPressureDrop As Boolean
         Get
@@ -607,7 +607,7 @@ Public Class CentralHeating
     ''' <summary>
     ''' All air-diffuser legend flags start on.
     ''' </summary>
-    Readonly _AirDiffuserLegendAddModelName As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddModelName As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddModelName As Boolean
         Get
@@ -618,7 +618,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _AirDiffuserLegendAddModelDimensions As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddModelDimensions As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddModelDimensions As Boolean
         Get
@@ -629,7 +629,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _AirDiffuserLegendAddAirFlow As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddAirFlow As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddAirFlow As Boolean
         Get
@@ -640,7 +640,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _AirDiffuserLegendAddPressureDrop As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddPressureDrop As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddPressureDrop As Boolean
         Get
@@ -651,7 +651,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _AirDiffuserLegendAddAirVelocity As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddAirVelocity As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddAirVelocity As Boolean
         Get
@@ -662,7 +662,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _AirDiffuserLegendAddNoiseLevel As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddNoiseLevel As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddNoiseLevel As Boolean
         Get
@@ -673,7 +673,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _AirDiffuserLegendAddAirThrow As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddAirThrow As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddAirThrow As Boolean
         Get
@@ -684,7 +684,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _AirDiffuserLegendAddSpigot As New TBoolean(Value:=True, updates:=True)
+    Readonly _AirDiffuserLegendAddSpigot As New TBoolean(Value:=True, serialize:=True)
 
     Public Property AirDiffuserLegendAddSpigot As Boolean
         Get
@@ -882,7 +882,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _VentilationSystem As New TBoolean(Value:=True, updates:=True)
+    Readonly _VentilationSystem As New TBoolean(Value:=True, serialize:=True)
 
     Property VentilationSystem As Boolean
         Get
@@ -1057,7 +1057,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _DAPANES_MONOSI As New TBoolean(Value:=True, updates:=True)
+    Readonly _DAPANES_MONOSI As New TBoolean(Value:=True, serialize:=True)
 
 
     Public Property DAPANES_PRINT_COLUMN23 As Boolean
@@ -1070,7 +1070,7 @@ Public Class CentralHeating
     End Property
 
 
-    Readonly _DAPANES_PRINT_COLUMN23 As New TBoolean(Value:=False, updates:=True)
+    Readonly _DAPANES_PRINT_COLUMN23 As New TBoolean(Value:=False, serialize:=True)
 
 
     Public Property PE_RE_FILE As String
@@ -1117,7 +1117,7 @@ Public Class CentralHeating
         End Set
     End Property
 
-    Readonly _RoomSurfacesViewWidthHeight As New TBoolean(Value:=False, updates:=True)
+    Readonly _RoomSurfacesViewWidthHeight As New TBoolean(Value:=False, serialize:=True)
 #End Region
 
 #Region "CorrectionFactor"

@@ -227,7 +227,7 @@ Partial Public Class HeatingProject
     ''' </summary>
     Private Sub EnsureAtLeastOneDefaultTableForEachProductCategory()
         For Each category As Categories In VelmeMex.Products.Manager.Instance.ProductCategories
-            If category <> Categories.Other Then
+            If category <> VelmeMex.Products.Categories.Other Then
                 ' GetProductTables must return a list, since the cast and the Add below depend
                 ' on it.
                 Dim tables As IList = DirectCast(GetProductTables(category), IList)
@@ -281,19 +281,19 @@ Partial Public Class HeatingProject
         Get
             ' The stored default must be of the property's table type. Another table type
             ' under this key fails the cast.
-            Return CType(GetDefaultTable(Categories.Radiator.ToString()), Products.RadiatorTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.Radiator.ToString()), Products.RadiatorTable)
         End Get
     End Property
 
     Public ReadOnly Property DefaultAirDiffuserTable As Products.AirDiffuserTable
         Get
-            Return CType(GetDefaultTable(Categories.AirDiffuser.ToString()), Products.AirDiffuserTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.AirDiffuser.ToString()), Products.AirDiffuserTable)
         End Get
     End Property
 
     Public ReadOnly Property DefaultHRVTable As Products.HRVTable
         Get
-            Return CType(GetDefaultTable(Categories.HRV.ToString()), Products.HRVTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.HRV.ToString()), Products.HRVTable)
         End Get
     End Property
 
@@ -305,7 +305,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultFCUTable As Products.FCUTable
         Get
-            Return CType(GetDefaultTable(Categories.FCU.ToString()), Products.FCUTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.FCU.ToString()), Products.FCUTable)
         End Get
     End Property
 
@@ -317,7 +317,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultHeatBoilerTable As Products.HeatBoilerTable
         Get
-            Return CType(GetDefaultTable(Categories.HeatBoiler.ToString()), Products.HeatBoilerTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.HeatBoiler.ToString()), Products.HeatBoilerTable)
         End Get
     End Property
 
@@ -359,19 +359,19 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultDXAirConditionerSplitSystemTable As Products.DXAirConditionerSplitSystemTable
         Get
-            Return CType(GetDefaultTable(Categories.DXAirConditionerSplitSystem.ToString()), Products.DXAirConditionerSplitSystemTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.DXAirConditionerSplitSystem.ToString()), Products.DXAirConditionerSplitSystemTable)
         End Get
     End Property
 
     Public ReadOnly Property DefaultDXAirConditionerOutDoorUnitTable As Products.DXAirConditionerOutDoorUnitTable
         Get
-            Return CType(GetDefaultTable(Categories.DXAirConditionerOutDoorUnit.ToString()), Products.DXAirConditionerOutDoorUnitTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.DXAirConditionerOutDoorUnit.ToString()), Products.DXAirConditionerOutDoorUnitTable)
         End Get
     End Property
 
     Public ReadOnly Property DefaultDXAirConditionerInDoorUnitTable As Products.DXAirConditionerInDoorUnitTable
         Get
-            Return CType(GetDefaultTable(Categories.DXAirConditionerInDoorUnit.ToString()), Products.DXAirConditionerInDoorUnitTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.DXAirConditionerInDoorUnit.ToString()), Products.DXAirConditionerInDoorUnitTable)
         End Get
     End Property
 
@@ -383,13 +383,13 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultGasBoilerTable As CrossDomain.Products.GasBoilerTable
         Get
-            Return CType(GetDefaultTable(Categories.GasBoiler.ToString()), CrossDomain.Products.GasBoilerTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.GasBoiler.ToString()), CrossDomain.Products.GasBoilerTable)
         End Get
     End Property
 
     Public ReadOnly Property DefaultBufferTankTable As CrossDomain.Products.BufferTankTable
         Get
-            Return CType(GetDefaultTable(Categories.BufferTank.ToString()), CrossDomain.Products.BufferTankTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.BufferTank.ToString()), CrossDomain.Products.BufferTankTable)
         End Get
     End Property
 
@@ -413,7 +413,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultCirculatorPumpTable As Piping.Products.PumpTable
         Get
-            Return CType(GetDefaultTable(Categories.CirculatorPump.ToString()), Piping.Products.PumpTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.CirculatorPump.ToString()), Piping.Products.PumpTable)
         End Get
     End Property
 
@@ -443,7 +443,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultDHWBoilerTable As CrossDomain.Products.DHWBoilerTable
         Get
-            Return CType(GetDefaultTable(Categories.DHWBoiler.ToString()), CrossDomain.Products.DHWBoilerTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.DHWBoiler.ToString()), CrossDomain.Products.DHWBoilerTable)
         End Get
     End Property
 
@@ -461,7 +461,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultHeatPumpTable As Products.HeatPumpTable
         Get
-            Return CType(GetDefaultTable(Categories.HeatPump.ToString()), Products.HeatPumpTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.HeatPump.ToString()), Products.HeatPumpTable)
         End Get
     End Property
 
@@ -473,7 +473,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultManifoldTable As Piping.Products.ManifoldTable
         Get
-            Return CType(GetDefaultTable(Categories.Manifold.ToString()), Piping.Products.ManifoldTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.Manifold.ToString()), Piping.Products.ManifoldTable)
         End Get
     End Property
 
@@ -485,7 +485,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultCustomMadeManifoldTable As Piping.Products.ManifoldTable
         Get
-            Return CType(GetDefaultTable(Categories.CustomMadeManifold.ToString()), Piping.Products.ManifoldTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.CustomMadeManifold.ToString()), Piping.Products.ManifoldTable)
         End Get
     End Property
 
@@ -497,7 +497,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultBoilerRoomManifoldTable As Piping.Products.ManifoldTable
         Get
-            Return CType(GetDefaultTable(Categories.BoilerRoomManifold.ToString()), Piping.Products.ManifoldTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.BoilerRoomManifold.ToString()), Piping.Products.ManifoldTable)
         End Get
     End Property
 
@@ -509,7 +509,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property DefaultUFHPlateTable As Products.UFHPlateTable
         Get
-            Return CType(GetDefaultTable(Categories.UFHPlate.ToString()), Products.UFHPlateTable)
+            Return CType(GetDefaultTable(VelmeMex.Products.Categories.UFHPlate.ToString()), Products.UFHPlateTable)
         End Get
     End Property
 

@@ -105,7 +105,7 @@ Partial Public Class HeatingProject
     ''' SupplyRootNode.Item. Only pipes whose FromElement is that generator begin a supply
     ''' branch. Later calls walk forward through ToElement.
     ''' </summary>
-    Public Sub Not_Used_LoadWaterSupplyNodes(SupplyRootNode As Tree(Of Object).Node, Optional myNode As Tree(Of Object).Node = Nothing)
+    Public Sub Not_Used_LoadWaterSupplyNodes(SupplyRootNode As VelmeMex.DataStructures.Tree(Of Object).Node, Optional myNode As VelmeMex.DataStructures.Tree(Of Object).Node = Nothing)
 
         Dim PowerUnitsDescription As String = $" {UnitConverter.GetUnitDescription(Units.Unit_Power, False)}"
         Dim UValueUnitsDescription As String = $" {UnitConverter.GetUnitDescription(Units.Unit_ThermalTransmittance, False)}"
@@ -117,7 +117,7 @@ Partial Public Class HeatingProject
             Dim _heatGenerator As Elements.HeatGenerator = SupplyRootNode.Item
             For Each _pipe As Elements.ConnectionPipe In _heatGenerator.ConnectedPipes
                 If _pipe.FromElement Is _heatGenerator Then
-                    Dim Node As Tree(Of Object).Node = SupplyRootNode.AddNode(_pipe.Guid.ToString, _pipe.Name, _pipe, GetElementIcon(_pipe))
+                    Dim Node As VelmeMex.DataStructures.Tree(Of Object).Node = SupplyRootNode.AddNode(_pipe.Guid.ToString, _pipe.Name, _pipe, GetElementIcon(_pipe))
                     Not_Used_LoadWaterSupplyNodes(SupplyRootNode, Node)
                 End If
             Next
@@ -128,7 +128,7 @@ Partial Public Class HeatingProject
                     Dim _heatingPipe As Elements.ConnectionPipe = myNode.Item
                     If _heatingPipe.ToElement IsNot Nothing Then
                         Dim strIcon As String = GetElementIcon(_heatingPipe.ToElement)
-                        Dim newNode As Tree(Of Object).Node, IsExistingElement As Boolean
+                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node, IsExistingElement As Boolean
                         ' Fittings of Type 1 are nested under the pipe node and start a new
                         ' branch level. Every other element is added beside the pipe, under
                         ' the pipe's parent, so an unbranched run stays on one level.
@@ -157,7 +157,7 @@ Partial Public Class HeatingProject
                     Dim _fitting As Piping.Elements.PipeFitting = myNode.Item
                     For Each _outPipe As Piping.Elements.ConnectionPipe In _fitting.ConnectedPipes
                         If _outPipe IsNot _inPipe Then
-                            Dim newNode As Tree(Of Object).Node
+                            Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node
                             If _fitting.Type = 1 Then
                                 newNode = myNode.AddNode(_outPipe.Guid.ToString, _outPipe.Name, _outPipe, GetElementIcon(_outPipe))
                             Else
@@ -177,7 +177,7 @@ Partial Public Class HeatingProject
                         ' N2 rounds the length to two decimals, so 12.345 is shown as
                         ' "L=12.35" followed by the length unit description.
                         circuitsDescription = circuit.Name & ", L=" & circuit.TotalPipeLength.ToString("N2") & LengthUnitsDescription
-                        Dim newNode As Tree(Of Object).Node = myNode.AddNode(circuit.Guid.ToString, circuitsDescription, circuit, GetElementIcon(circuit))
+                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node = myNode.AddNode(circuit.Guid.ToString, circuitsDescription, circuit, GetElementIcon(circuit))
                     Next
             End Select
 
@@ -189,7 +189,7 @@ Partial Public Class HeatingProject
     ''' Mirrors the supply walk in the other direction. It starts from pipes whose ToElement is
     ''' the generator and moves backwards through FromElement.
     ''' </summary>
-    Public Sub Not_Used_LoadWaterReturnNodes(ReturnRootNode As Tree(Of Object).Node, Optional myNode As Tree(Of Object).Node = Nothing)
+    Public Sub Not_Used_LoadWaterReturnNodes(ReturnRootNode As VelmeMex.DataStructures.Tree(Of Object).Node, Optional myNode As VelmeMex.DataStructures.Tree(Of Object).Node = Nothing)
 
         Dim PowerUnitsDescription As String = " " & UnitConverter.GetUnitDescription(Units.Unit_Power, False)
         Dim UValueUnitsDescription As String = " " & UnitConverter.GetUnitDescription(Units.Unit_ThermalTransmittance, False)
@@ -201,7 +201,7 @@ Partial Public Class HeatingProject
             Dim _heatGenerator As Elements.HeatGenerator = ReturnRootNode.Item
             For Each _pipe As Elements.ConnectionPipe In _heatGenerator.ConnectedPipes
                 If _pipe.ToElement Is _heatGenerator Then
-                    Dim Node As Tree(Of Object).Node = ReturnRootNode.AddNode(_pipe.Guid.ToString, _pipe.Name, _pipe, GetElementIcon(_pipe))
+                    Dim Node As VelmeMex.DataStructures.Tree(Of Object).Node = ReturnRootNode.AddNode(_pipe.Guid.ToString, _pipe.Name, _pipe, GetElementIcon(_pipe))
                     Not_Used_LoadWaterReturnNodes(ReturnRootNode, Node)
                 End If
             Next
@@ -215,7 +215,7 @@ Partial Public Class HeatingProject
                     Dim _heatingPipe As Elements.ConnectionPipe = myNode.Item
                     If _heatingPipe.FromElement IsNot Nothing Then
                         Dim strIcon As String = GetElementIcon(_heatingPipe.FromElement)
-                        Dim newNode As Tree(Of Object).Node, IsExistingElement As Boolean
+                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node, IsExistingElement As Boolean
                         If TypeOf _heatingPipe.FromElement Is Piping.Elements.PipeFitting AndAlso DirectCast(_heatingPipe.FromElement, Piping.Elements.PipeFitting).Type = 1 Then
                             newNode = myNode.AddNode(_heatingPipe.FromElement.Guid.ToString, _heatingPipe.FromElement.Name, _heatingPipe.FromElement, strIcon)
                         Else
@@ -233,7 +233,7 @@ Partial Public Class HeatingProject
                     Dim _fitting As Piping.Elements.PipeFitting = myNode.Item
                     For Each _outPipe As Piping.Elements.ConnectionPipe In _fitting.ConnectedPipes
                         If _outPipe IsNot _inPipe Then
-                            Dim newNode As Tree(Of Object).Node
+                            Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node
                             If _fitting.Type = 1 Then
                                 newNode = myNode.AddNode(_outPipe.Guid.ToString, _outPipe.Name, _outPipe, GetElementIcon(_outPipe))
                             Else
@@ -249,7 +249,7 @@ Partial Public Class HeatingProject
                     Dim collector As Piping.Elements.Manifold = myNode.Item
                     For Each circuit As Elements.UnderfloorCircuit In collector.UnderFloorCircuits
                         circuitsDescription = circuit.Name & ", L=" & circuit.TotalPipeLength.ToString("N2") & LengthUnitsDescription
-                        Dim newNode As Tree(Of Object).Node = myNode.AddNode(circuit.Guid.ToString, circuitsDescription, circuit, GetElementIcon(circuit))
+                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node = myNode.AddNode(circuit.Guid.ToString, circuitsDescription, circuit, GetElementIcon(circuit))
                     Next
             End Select
         End If

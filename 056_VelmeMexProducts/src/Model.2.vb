@@ -255,6 +255,85 @@ Public Enum Categories
     Pumps = CirculatorPumps
     PipeAcessories = PipeAccessories
     PipingSystemAccessories = PipeAccessories
+
+    ''' <summary>
+    ''' Heating categories the heating program names on their own: the manifold kinds, the pipe
+    ''' kinds, the measurement tables of the air terminals and the pump and pool kinds, each with a
+    ''' value of its own from 601 on, since the heating manager keys dictionaries by them.
+    ''' </summary>
+    <Attributes.Domain(Domain.Heating)> Collector = 601
+    <Attributes.Domain(Domain.Heating)> Small_Diameter_Collector
+    <Attributes.Domain(Domain.Heating)> Shunt_Manifold
+    <Attributes.Domain(Domain.Heating)> PVC_Pipe
+    <Attributes.Domain(Domain.Heating)> PERT_Pipe
+    <Attributes.Domain(Domain.Heating)> PP_R_Pipe
+    <Attributes.Domain(Domain.Heating)> measurement_grp_Polyethylene_pipe
+    <Attributes.Domain(Domain.AirConditioning)> diffuser_model_wsp_filter
+    <Attributes.Domain(Domain.AirConditioning)> diffuser_model_wfp_filter
+    <Attributes.Domain(Domain.Heating)> well_pump
+    <Attributes.Domain(Domain.Heating)> pool_pump
+    <Attributes.Domain(Domain.AirConditioning)> Cooler
+    <Attributes.Domain(Domain.Heating)> drainage_pool
+    <Attributes.Domain(Domain.Heating)> exploitation_control_pool
+    <Attributes.Domain(Domain.Heating)> filter_pool
+    <Attributes.Domain(Domain.Heating)> water_treatment_pool
+    <Attributes.Domain(Domain.Heating)> pump_pool
+    <Attributes.Domain(Domain.Heating)> well_wcflow
+    ''' <summary>Image names only: the drawing of a heat emitter and the renovation picture.</summary>
+    <Attributes.Domain(Domain.Heating)> HeatingEmmiterDraw
+    <Attributes.Domain(Domain.Heating)> Renovation
+
+    ''' <summary>Other names the heating code uses for the categories above.</summary>
+    Radiator = Radiators
+    Panel = Radiators
+    Boiler = HeatingBoilers
+    HeatBoiler = HeatingBoilers
+    BoilerStandar = HeatingBoilers
+    Burner = Burners
+    Expansion_tank = ExpansionTanks
+    ExpTank = ExpansionTanks
+    heat_pump_pool = HeatPumps
+    HeatPump = HeatPumps
+    HeatPump_Mono = HeatPumps
+    FCU = FCUs
+    FCUnit = FCUs
+    DHWBoiler = DHWBoilers
+    DHW_Boiler = DHWBoilers
+    BoilerDHW = DHWBoilers
+    Gas_Boiler = GasBoilers
+    GasBoiler = GasBoilers
+    BoilerCond = GasBoilers
+    BufferTank = BufferTanks
+    DX_Air_Conditioner_Split_System = DXAirConditionerSplitSystems
+    DXSplitSystem = DXAirConditionerSplitSystems
+    DXAirConditionerSplitSystem = DXAirConditionerSplitSystems
+    AirCond_DirectExpansion_Split = DXAirConditionerSplitSystems
+    DX_Air_Conditioner_Out_Door_Units = DXAirConditionerOutdoors
+    DXSplitSystemOut = DXAirConditionerOutdoors
+    DXAirConditionerOutDoorUnit = DXAirConditionerOutdoors
+    AirCond_DirectExpansion_OutDoorUnit = DXAirConditionerOutdoors
+    DX_Air_Conditioner_In_Door_Units = DXAirConditionerIndoors
+    DXSplitSystemIn = DXAirConditionerIndoors
+    DXAirConditionerInDoorUnit = DXAirConditionerIndoors
+    AirCond_DirectExpansion_InDoorUnit = DXAirConditionerIndoors
+    AirDiffuser = AirDiffusers
+    Cat_AirDiffusers = AirDiffusers
+    HRV = HeatRecoveryVentilators
+    HeatRecVentil = HeatRecoveryVentilators
+    UFHPlate = UFHPlates
+    UnderfloorHeatingPlate = UFHPlates
+    Manifold = ApartmentManifolds
+    Manifold_Standar = ApartmentManifolds
+    BoilerManifold = BoilerRoomManifolds
+    BoilerRoomManifold = BoilerRoomManifolds
+    CustomMadeManifold = CustomMadeManifolds
+    Pump = CirculatorPumps
+    CirculatorPump = CirculatorPumps
+    heating_cooling_pump = CirculatorPumps
+    RectDuct = RectangularDucts
+    ''' <summary>The tubes of underfloor heating.</summary>
+    Tubes = PERT_Pipe
+    HeatingPipes = PERT_Pipe
 End Enum
 
 Namespace Pricing

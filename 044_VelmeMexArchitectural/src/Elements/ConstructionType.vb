@@ -121,10 +121,16 @@ Namespace Elements
 #End Region
 
 #Region "Constructors"
+        ''' <summary>
+        ''' A layer added to Details is joined to this type, which its thickness reads (an air film
+        ''' at either end has none).
+        ''' </summary>
         Public Sub New()
+            AddHandler _Details.AddedItem, Sub(list, d) d.ConstructionType = Me
         End Sub
 
         Public Sub New(code As String, umaxCategory As UMaxRestrictionsCategory, name As String)
+            Me.New()
             _Code.Value = code
             _UmaxCategory.Value = umaxCategory
             _Name.Value = name

@@ -50,7 +50,7 @@ Public Class Surface
     Private _Angle As New TDouble()
     Private _DepthZ As New TDouble()
     Private _WallColor As TInteger = New TInteger(WallColor.UndefinedS, "", "", Decimal.MinValue, Decimal.MaxValue, 1, "COLOR_FLAG")
-    Private _AddedBy As TInteger = New TInteger(AddedBy.User)
+    Private _AddedBy As TInteger = New TInteger(AddedBy.SurfaceDiscoverer)
     Private _UserSpecifiedArea As New TDouble()
     Private _ExposedPerimeter As New TDouble()
     ''' <summary>
@@ -83,7 +83,8 @@ Public Class Surface
     Public Sub New()
     End Sub
     ''' <summary>
-    ''' AddedBy has no setter, so this is the only way it can differ from User. Area, U, Gw and the
+    ''' AddedBy has no setter, so this is the only way it can differ from SurfaceDiscoverer (the
+    ''' default, with area and U from the model; User-added surfaces pass User). Area, U, Gw and the
     ''' Orientation setter branch on it.
     ''' </summary>
     Public Sub New(addedBy As AddedBy)
@@ -579,8 +580,8 @@ Public Class Surface
         Return s
     End Function
     ''' <summary>
-    ''' The copy gets a new guid and keeps the default AddedBy.User, so its Area and U take the
-    ''' user-added paths. UserSpecifiedArea is not copied, so Area reads 0 until it is set.
+    ''' The copy gets a new guid and keeps the default AddedBy.SurfaceDiscoverer, so its Area and U
+    ''' come from the model. UserSpecifiedArea is not copied.
     ''' HeatingType, CoolingType, Tilt, WallColor, Bi, InsulationCategory, the three shading objects
     ''' and Owner are not copied either.
     ''' </summary>

@@ -174,6 +174,8 @@ Public Class aPoint
         Undefined = 1000
 
         SymbolAnchorPoint = 2001
+        ''' <summary>An extra snap point a tool offers besides the element points (the floor heating tool's layout, wall and tile anchors).</summary>
+        AdditionalAnchor = 2003
         SuggestedRoutePoint = 2002
 
         DimensionFromPoint = 2100

@@ -422,9 +422,10 @@ Namespace SurfaceDiscovery
             Dim rigidSurfaces As IEnumerable(Of Surface) = GetWallRigidSurfaces(wall, polylineSegment, baseline)
             Dim openingSurfaces As IEnumerable(Of Surface) = GetWallOpeningSurfaces(wall, baseline)
             ' Ground strips never get openings as holes. An opening becomes a hole only in a strip
-            ' whose height span contains the opening's.
+            ' whose height span contains the opening's; an opening face starts 0.001 below its sill
+            ' (GetLeftFace), so a door standing on the wall's bottom still counts.
             rigidSurfaces.Where(Function(s) s.ContactType <> SurfaceContactType.ToGround).ToList.ForEach(Sub(s)
-                                                                                                             s.InnerPolylines = openingSurfaces.Select(Function(o) o.OuterPolyline).Where(Function(o) s.AbsoluteHeightSpan.Contains(o.HeightSpan)).ToArray
+                                                                                                             s.InnerPolylines = openingSurfaces.Select(Function(o) o.OuterPolyline).Where(Function(o) New HeightSpan(s.AbsoluteHeightSpan.Bottom - 0.002, s.AbsoluteHeightSpan.Top).Contains(o.HeightSpan)).ToArray
                                                                                                          End Sub)
 
             Return rigidSurfaces.Concat(openingSurfaces)

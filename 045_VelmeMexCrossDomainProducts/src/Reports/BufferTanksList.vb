@@ -178,7 +178,7 @@ Namespace Reports
                 .AddCell(_Strings("IndicativePhoto"), backcolor:=VelmeMex.Documents.Document.ReportTableHeaderColor)
                 ' The photo is scaled to half the page's net width; for example, a net width of
                 ' 170 gives an image 85 wide.
-                .AddCell(New Table.Cell(New VelmeMex.Documents.Image(family.ImageBitmap, PageNetWidth * 0.5, True), halign:=Style.HorizontalAlignments.Center))
+                .AddCell(New Table.Cell(New VelmeMex.Documents.Image(family.ImageBitmap, PageNetWidth * 0.5, True), aHorizontalAlignment:=Style.HorizontalAlignments.Center))
             End With
             Return t
         End Function
@@ -192,7 +192,7 @@ Namespace Reports
                 .Cell_ActiveBackColor = VelmeMex.Documents.Document.ReportTableHeaderColor
                 .AddCell(_Strings("DimensionDrawing"), backcolor:=VelmeMex.Documents.Document.ReportTableHeaderColor)
                 ' The drawing is scaled to half the net page width, like the photo table.
-                .AddCell(New Table.Cell(New VelmeMex.Documents.Image(family.DimensionDrawingBitmap, PageNetWidth * 0.5, True), halign:=Style.HorizontalAlignments.Center))
+                .AddCell(New Table.Cell(New VelmeMex.Documents.Image(family.DimensionDrawingBitmap, PageNetWidth * 0.5, True), aHorizontalAlignment:=Style.HorizontalAlignments.Center))
             End With
             Return t
         End Function

@@ -91,7 +91,7 @@ Namespace Reports
 
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
 
             ' Clearing first means repeated calls replace the content rather than append a second
             ' copy of every family.

@@ -28,19 +28,19 @@ Public Class Util
         If TypeOf Model Is GasBoilerModel Then
             With CType(Model, GasBoilerModel)
                 'Draw Body:
-                .GetModel3DFigures(doc.vdDoc, Color.LightGray, 801, RenderMode).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                .GetModel3DFigures(doc.vdDoc, Color.LightGray, 801, RenderMode, 18, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 Select Case VelmeMex.Applications.Application.Current.Id
                     ' In this edition a gas boiler shows only its hot and cold water ports and no
                     ' heating ports.
-                    Case VelmeMex.Applications.Product.Garrezo
+                    Case VelmeMex.Applications.IDs.Garrezo
                         'Draw Ports:
                         .ConnectionPortDHWOutlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                         .ConnectionPortDCWInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                     Case Else
                         'heating Ports
-                        .HeatingPort().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                        .ConnectionPortHeatingWaterInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                         .ConnectionPortHeatingWaterOutlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 End Select
 
@@ -49,19 +49,19 @@ Public Class Util
         ElseIf TypeOf Model Is DHWBoilerModel Then
             With CType(Model, DHWBoilerModel)
                 'Draw Body:
-                .GetModel3DFigures(doc.vdDoc, Color.LightGray, 801, RenderMode).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                .GetModel3DFigures(doc.vdDoc, Color.LightGray, 801, RenderMode, 18, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 Select Case VelmeMex.Applications.Application.Current.Id
                     ' In this edition the hot and cold water ports are added to the heating, solar
                     ' and boiler ports, not drawn in their place.
-                    Case VelmeMex.Applications.Product.Garrezo
+                    Case VelmeMex.Applications.IDs.Garrezo
                         'Draw Ports:
                         .ConnectionPortDHWOutlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                         .ConnectionPortDCWInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 End Select
 
                 'heating Ports
-                .HeatingPort().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                .ConnectionPortSolarInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 .ConnectionPortSolarOutlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 .ConnectionPortBoilerInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
@@ -71,10 +71,10 @@ Public Class Util
         ElseIf TypeOf Model Is BufferTankModel Then
             With CType(Model, BufferTankModel)
                 'Draw Body:
-                .GetModel3DFigures(doc.vdDoc, .BufferTankTable.TankOutsideColor, 801, RenderMode).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                .GetModel3DFigures(doc.vdDoc, .BufferTankTable.TankOutsideColor, 801, RenderMode, 18, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 'heating Ports
-                .HeatingPort().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                .ConnectionPortSource1_a1_Inlet().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 .ConnectionPortSource1_a2_Outlet().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 ' Each optional port pair is drawn only when the tank table enables it. Both ports

@@ -986,7 +986,7 @@ Public Class CommonSketches
 
     End Function
 
-    Public Shared Function GetHorizontalCylinderFigures(d As vdDocument, Diameter As Double, Length As Double, MidPoint As Point, Color As System.Drawing.Color, Rotation As Double, Optional NrOfSideFaces As Integer = 20) As List(Of vdFigure)
+    Public Shared Function GetHorizontalCylinderFigures(d As vdDocument, Diameter As Double, Length As Double, MidPoint As Point, Color As System.Drawing.Color, Optional Rotation As Double = 0, Optional NrOfSideFaces As Integer = 20) As List(Of vdFigure)
         Dim lFigures = GetCylinderFigures(d, Diameter, Length, Color, Nothing, NrOfSideFaces)
         Dim mat As New Matrix()
         mat.TranslateMatrix(0, 0, -Length / 2)

@@ -65,6 +65,9 @@ Public Class Constants
   Public Const MOVE_LEFT = System.Math.PI
   Public Const MOVE_DOWN = 1.5 * System.Math.PI
 
+  ''' <summary>The name of the drawing's default layer, which every drawing has.</summary>
+  Public Const LayerZero As String = "0"
+
 
   ''' <summary>
   ''' An unset field holds 0, which is Red rather than ByLayer or ByBlock. Lime and LightGreen share
@@ -109,6 +112,8 @@ Public Class Constants
       ''' <summary>Other names: black on white paper, light grey, the default (by layer).</summary>
       BlackWhite = 7
       LtGray = 9
+      ''' <summary>The engine's bright blue, pen 150 (0, 127, 255).</summary>
+      BrightBlue = 149
       [Default] = ByLayer
   End Enum
 
@@ -194,6 +199,8 @@ Public Class Constants
       ''' <summary>A dashed (discontinuous) line.</summary>
       DiscontinueLine = DASHED
       SolidLine = SOLID
+      ''' <summary>A continuous line: solid.</summary>
+      Continuous = SOLID
   End Enum
 
 

@@ -82,6 +82,20 @@ Public Class PVStringFloorPlan
         End Set
     End Property
 
+    ''' <summary>
+    ''' The wall the strings are mounted on; Nothing for strings on a roof or on the ground,
+    ''' which is where they are laid out.
+    ''' </summary>
+    Public Property Wall As Wall Implements IElementInRoom.Wall
+        Get
+            Return TryCast(_Wall.Obj, Wall)
+        End Get
+        Set(value As Wall)
+            _Wall.Obj = value
+        End Set
+    End Property
+    Private ReadOnly _Wall As New ObjectReference
+
     Public Sub New()
 
     End Sub
@@ -739,7 +753,7 @@ Public Class PVStringFloorPlan
     Public Overrides Function GetOutline(Document As vdDocument, color As Drawing.Color,
                                          mouseDownPoint As aPoint) As List(Of vdFigure)
         ' The outline is the full 2D sketch. The color and mouseDownPoint arguments are not used.
-        Return GetSketch(Document, False, Sketcher2D.SketchType.Elevation).Figures
+        Return GetSketch(Document, False, Sketcher2D.SketchType.Normal).Figures
     End Function
 
     Public ReadOnly Property PanelWidth As Double

@@ -237,7 +237,7 @@ Class CableLineTool
     ''' and locked offsets are cleared, the suggestion sketch is removed from the model and the
     ''' rejection flag is reset.
     ''' </summary>
-    Public Sub Reset()
+    Public Sub Reset() Implements Architectural.Tools.ITool.Reset
         LastAddedCableLine = Nothing
         _CableLine.Color = _Project.ToolSettings.CableLineColor
         _CableLine.PenWidth = _Project.ToolSettings.CableLinePenWidth
@@ -262,7 +262,7 @@ Class CableLineTool
         document.Redraw(True)
     End Sub
 
-    Public Sub SetDocument(document As vdDocument)
+    Public Sub SetDocument(document As vdDocument) Implements Architectural.Tools.ITool.SetDocument
         Me.document = document
     End Sub
 
@@ -996,7 +996,7 @@ Class CableLineTool
     End Function
 
     Private Function GetPolylineFromPoint(p As Point, polylines As List(Of Polyline)) As Polyline
-        For Each l In polylines
+        For Each l As Polyline In polylines
             If l.Includes(p) OrElse l.IsPointOnPolyline(p, 0.0001) Then Return l
         Next
         Return Nothing
@@ -1304,7 +1304,7 @@ Class CableLineTool
     ''' nearest.
     ''' </summary>
     Private Function CheckSnap_AddDeleteVertex(ByRef pt As aPoint) As Boolean
-        For Each l In _CableLines
+        For Each l As CableLine In _CableLines
             If l.IsPointInside(pt, 10 * document.ActiveLayOut.PixelSize) Then
                 If _Mode <> Mode.AddVertex Then
                     For Each v In l.Polyline.Vertexes
@@ -1760,7 +1760,7 @@ Class CableLineTool
                             Dim offset = room.Polyline.GetOffsetInside(i * lSensitivity)
                             If offset.Count > 0 Then
                                 offsets.Add(offset(0))
-                                For Each l In offset(0).LineSegments
+                                For Each l As Line In offset(0).LineSegments
                                     Dim p As Point = CurrentPoint.GetProjection(l)
                                     If p Is Nothing Then Continue For
                                     Dim distance As Double = p.Distance2D(CurrentPoint)
@@ -1854,7 +1854,7 @@ Class CableLineTool
                                 Dim offset = room.Polyline.GetOffsetInside(i * lSensitivity)
                                 If offset.Count > 0 Then
                                     offsets.Add(offset(0))
-                                    For Each l In offset(0).LineSegments
+                                    For Each l As Line In offset(0).LineSegments
                                         Dim p As Point = CurrentPoint.GetProjection(l)
                                         If p Is Nothing Then Continue For
                                         Dim distance As Double = p.Distance2D(CurrentPoint)

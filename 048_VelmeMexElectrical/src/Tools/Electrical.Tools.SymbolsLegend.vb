@@ -55,7 +55,7 @@ Namespace Tools
         Public Shared Function GetBridgedPolylinesGraph_OLD(Polylines As List(Of Polyline)) As Geometry.Graph
             Dim lines As List(Of Line) = GetPolylineBridges(Polylines)
             For Each line In lines
-                For Each l In Polylines
+                For Each l As Polyline In Polylines
                     If Not l.HasSameVertex(line.FromPoint) AndAlso l.IsPointOnPolyline(line.FromPoint, 0.0001) Then l.InsertVertex(line.FromPoint, Nothing)
                     If Not l.HasSameVertex(line.ToPoint) AndAlso l.IsPointOnPolyline(line.ToPoint, 0.0001) Then l.InsertVertex(line.ToPoint, Nothing)
                 Next
@@ -74,7 +74,7 @@ Namespace Tools
                 i += 1
             Next
 
-            For Each l In lines
+            For Each l As Line In lines
                 g.AddEdge(l.FromPoint, l.ToPoint)
             Next
 
@@ -92,7 +92,7 @@ Namespace Tools
             ' changed in place. Without this, GetNode below could not find a node at a bridge end,
             ' and that bridge would be dropped.
             For Each line In lines
-                For Each l In Polylines
+                For Each l As Polyline In Polylines
                     ' The HasSameVertex check keeps an end that already is a vertex from being
                     ' inserted twice. 0.0001 is the on-polyline tolerance.
                     If Not l.HasSameVertex(line.FromPoint) AndAlso l.IsPointOnPolyline(line.FromPoint, 0.0001) Then l.InsertVertex(line.FromPoint, Nothing)

@@ -60,7 +60,7 @@ Namespace Tools
                     ' Names are compared without regard to case, so a change in case alone records
                     ' nothing.
                     If newValue.Name.ToLowerInvariant <> oldValue.ToLowerInvariant Then
-                        For Each l In selection
+                        For Each l As Object In selection
                             result.Add(New Undo.UndoableChange(l, propertyPath, newValue.Name, oldValue))
                         Next
                         ' Only the name string is stored, both in the undo changes and in the
@@ -78,7 +78,7 @@ Namespace Tools
 
                         Dim nLW As Double = System.Math.Round(newLW / 100, 2)
 
-                        For Each l In selection
+                        For Each l As Object In selection
                             result.Add(New Undo.UndoableChange(l, "LineWeight", nLW, oldLW))
                         Next
                         pg.SetPropertyValue(propertyPath, nLW)
@@ -98,7 +98,7 @@ Namespace Tools
                         ' becomes 0.35.
                         Dim nPW As Double = System.Math.Round(dlg.finalSelected / 1000, 3)
 
-                        For Each l In selection
+                        For Each l As Object In selection
                             result.Add(New Undo.UndoableChange(l, "PenWidth", nPW, oldPW))
                         Next
                         pg.SetPropertyValue(propertyPath, nPW)

@@ -143,7 +143,7 @@ Friend Class EquipmentTool
         End If
 
     End Sub
-    Public Sub DeactivateTool()
+    Public Sub DeactivateTool() Implements Architectural.Tools.ITool.DeactivateTool
         RaiseEvent Deactivate(Nothing)
     End Sub
     ''' <summary>
@@ -167,7 +167,7 @@ Friend Class EquipmentTool
     ''' including zero, gets only the shared layout and appearance properties, so Selection(0) is
     ''' never read in that case.
     ''' </summary>
-    Public Sub InitializePropertyGrid(pg As VelmeMex.WindowsForms.XPropertyGrid, Selection As List(Of Architectural.Elements.Element))
+    Public Sub InitializePropertyGrid(pg As VelmeMex.WindowsForms.XPropertyGrid, Selection As List(Of Architectural.Elements.Element)) Implements Architectural.Tools.ITool.InitializePropertyGrid
 
         ' The PV array branch leaves this default, so its ModelName button shows the PV string
         ' image.
@@ -422,7 +422,7 @@ Friend Class EquipmentTool
             Return _Toolset
         End Get
     End Property
-    Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements Architectural.Tools.ITool.UpdateMyToolset
         Me.Toolset.UpdateToolState(toolkey, e)
         Dim Value = Me.Toolset.GetToolValue(toolkey, e)
         If Value Is Nothing Then Exit Sub
@@ -436,7 +436,7 @@ Friend Class EquipmentTool
     Public Sub Action(cmd As String, arg As Object) Implements Architectural.Tools.ITool.Action
 
     End Sub
-    Public Sub Delete() Implements Architectural.Tools.ITool.Delete
+    Public Sub Delete()
 
 
     End Sub
@@ -641,7 +641,7 @@ Friend Class EquipmentTool
     ''' OrthoPoint carries the action's ortho constraint into the point, expressed in the building's
     ''' length unit. The document tooltip is cleared on every call.
     ''' </summary>
-    Public Function GetCurrentPoint(act As BaseAction) As aPoint Implements Architectural.Tools.ITool.GetCurrentPoint
+    Public Function GetCurrentPoint(act As BaseAction) As aPoint
 
 
         document.ToolTipText = ""

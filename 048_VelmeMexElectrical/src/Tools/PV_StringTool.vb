@@ -98,7 +98,7 @@ Public Class PV_StringTool
 		End If
 	End Sub
 
-	Public Sub DeactivateTool()
+	Public Sub DeactivateTool() Implements Architectural.Tools.ITool.DeactivateTool
 		RaiseEvent Deactivate(Nothing)
 	End Sub
 
@@ -684,7 +684,7 @@ Public Class PV_StringTool
 		Return selectedToolset
 	End Function
 
-	Public Sub SetDocument(document As vdObjects.vdDocument)
+	Public Sub SetDocument(document As vdObjects.vdDocument) Implements Architectural.Tools.ITool.SetDocument
 		Me.document = document
 	End Sub
 

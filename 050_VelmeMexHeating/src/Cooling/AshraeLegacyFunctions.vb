@@ -397,7 +397,7 @@ Public Class AshraeLegacyFunctions
     Friend Shared Function RoomTransferFunctionCoefficients(ByVal room As Architectural.Room, ByVal ncomponent As Integer) As Double()
 
         ' coefficients from Table 1a or Appendix D of the ASHRAE handbook
-        Dim aircirculationDictionary As New Dictionary(Of Global.VelmeMex.Heating.Cooling.CoolingSettings.RTFAirCirculationIndex, Double())
+        Dim aircirculationDictionary As New Dictionary(Of Global.VelmeMex.Heating.CoolingSettings.RTFAirCirculationIndex, Double())
         aircirculationDictionary.Add(CoolingSettings.RTFAirCirculationIndex.Low, New Double() {-0.88, -0.92, -0.95, -0.97, -0.98})
         aircirculationDictionary.Add(CoolingSettings.RTFAirCirculationIndex.Medium, New Double() {-0.84, -0.9, -0.94, -0.96, -0.97})
         aircirculationDictionary.Add(CoolingSettings.RTFAirCirculationIndex.High, New Double() {-0.81, -0.88, -0.93, -0.95, -0.97})
@@ -414,7 +414,7 @@ Public Class AshraeLegacyFunctions
         roomEnvelopesDictionary.Add(CoolingSettings.RTFRoomEnvelopeIndex.Medium, New Double() {0.197, 0.681, 1.0})
         roomEnvelopesDictionary.Add(CoolingSettings.RTFRoomEnvelopeIndex.Heavy, New Double() {0.187, 0.676, 1.0})
 
-        Dim furnishingsDictionary As New Dictionary(Of Global.VelmeMex.Heating.Cooling.CoolingSettings.RTFFurnishingIndex, Double)
+        Dim furnishingsDictionary As New Dictionary(Of Global.VelmeMex.Heating.CoolingSettings.RTFFurnishingIndex, Double)
         furnishingsDictionary.Add(CoolingSettings.RTFFurnishingIndex.Heavy, 0.45)
         furnishingsDictionary.Add(CoolingSettings.RTFFurnishingIndex.Normal1, 0.55)
         furnishingsDictionary.Add(CoolingSettings.RTFFurnishingIndex.Normal2, 0.65)

@@ -1,4 +1,4 @@
-Imports VelmeMex.Heating.Cooling.CoolingSettings
+Imports VelmeMex.Heating.CoolingSettings
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.Heating.Cooling
 Imports VelmeMex.DataTypes

@@ -104,8 +104,8 @@ Namespace Elements
                                                    "")
 
 
-        Protected _IndoorBoundingBox As New Box()
-        Protected _IndoorLegendBoundingBox As New Box()
+        Protected _IndoorBoundingBox As New VelmeMex.Geometry.Box()
+        Protected _IndoorLegendBoundingBox As New VelmeMex.Geometry.Box()
 
 #End Region
 
@@ -269,7 +269,7 @@ Namespace Elements
 
             ' The box starts from the outdoor unit alone. The outdoor legend is added only when
             ' visible, and the indoor unit always.
-            Me._BoundingBox = Box.FromBoxes(Me._ElementBoundingBox)
+            Me._BoundingBox = VelmeMex.Geometry.Box.FromBoxes(Me._ElementBoundingBox)
 
             If (Me.IsLegendVisible) Then Me._BoundingBox.ExpandToInclude(Me._LegendBoundingBox)
 
@@ -333,12 +333,12 @@ Namespace Elements
                 Return cnp
             End Get
         End Property
-        Private Function GetElementBoundingBox() As Box
+        Private Function GetElementBoundingBox() As VelmeMex.Geometry.Box
             Dim r As New Rectangle(Me.LengthU, Me.DepthU, Me.Point, Me.Angle)
-            Return New Box(r.ToPolyline)
+            Return New VelmeMex.Geometry.Box(r.ToPolyline)
         End Function
 
-        Private Function GetInDoorUnitBoundingBox() As Box
+        Private Function GetInDoorUnitBoundingBox() As VelmeMex.Geometry.Box
 
             ' Indoor dimensions come from the model, so Model must be set before geometry is
             ' updated.
@@ -346,10 +346,10 @@ Namespace Elements
             Dim unitDepth As Double = ConvertDimensionsToLength(Model.IU_Depth, Me.Building.LengthUnit)
 
             Dim r As New Rectangle(unitLength, unitDepth, Me.IndoorPoint, Me.IndoorAngle)
-            Return New Box(r.ToPolyline)
+            Return New VelmeMex.Geometry.Box(r.ToPolyline)
         End Function
 
-        Protected Function GetIndoorLegendBoundingBox() As Box
+        Protected Function GetIndoorLegendBoundingBox() As VelmeMex.Geometry.Box
             ' Lines are spaced at 1.7× the text height. With height 0.1: dY = 0.17, height = 3 ×
             ' 0.17 = 0.51, width = 16 × 0.1 = 1.6.
             Dim dY As Double = Me.IndoorLegendTextHeight * 1.7              'line separation
@@ -362,7 +362,7 @@ Namespace Elements
             Dim topPoint As Point = Me.IndoorLegendPoint.Polar(DToR(Me.IndoorLegendAngle, False) + Math.PI / 2, legendHeight)
             ' All four corners of the legend rectangle, rotated by IndoorLegendAngle, are passed
             ' in, so the box covers the rectangle at any angle.
-            Return Box.FromPoints(rightBottomPoint, rightTopPoint, topPoint, Me.IndoorLegendPoint)
+            Return VelmeMex.Geometry.Box.FromPoints(rightBottomPoint, rightTopPoint, topPoint, Me.IndoorLegendPoint)
         End Function
 
         ''' <summary>
@@ -439,7 +439,7 @@ Namespace Elements
         ''' Gets the indoor unit's BoundingBox
         ''' </summary>
         ''' <remarks></remarks>
-        Public ReadOnly Property IndoorBoundingBox() As Box
+        Public ReadOnly Property IndoorBoundingBox() As VelmeMex.Geometry.Box
             Get
                 Return Me._IndoorBoundingBox
             End Get
@@ -530,7 +530,7 @@ Namespace Elements
         ''' Gets the legend's BoundingBox
         ''' </summary>
         ''' <remarks></remarks>
-        Public ReadOnly Property IndoorLegendBoundingBox() As Box
+        Public ReadOnly Property IndoorLegendBoundingBox() As VelmeMex.Geometry.Box
             Get
                 Return Me._IndoorLegendBoundingBox
             End Get
@@ -611,7 +611,7 @@ Namespace Elements
         ''' Returns if the element's boundingbox is inside the selectionbox
         ''' </summary>
         ''' <remarks></remarks>
-        Public Overrides Function IsInsideSelectionWindow(ByVal window As Box) As Boolean
+        Public Overrides Function IsInsideSelectionWindow(ByVal window As VelmeMex.Geometry.Box) As Boolean
 
             Dim res = MyBase.IsInsideSelectionWindow(window)
             ' The element counts as selected when any one part lies inside the window: the outdoor

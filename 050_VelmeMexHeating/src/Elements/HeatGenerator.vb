@@ -60,8 +60,8 @@ Namespace Elements
         Protected _LegendAngle As New TDouble(0, "°", "N1", 0D, 360D, 1D, , , , "Cat_LegendBox")
         Protected _LegendTextHeight As New TDoubleU(0.1, 801, "", "", 0.05, 1, 0.01, , , , "Cat_LegendBox", , False)
 
-        Protected _ElementBoundingBox As New Box
-        Protected _LegendBoundingBox As New Box
+        Protected _ElementBoundingBox As New VelmeMex.Geometry.Box
+        Protected _LegendBoundingBox As New VelmeMex.Geometry.Box
 
         Protected _InletAccessories As New PipeAccessoryCollection
         Protected _OutletAccessories As New PipeAccessoryCollection
@@ -489,7 +489,7 @@ Namespace Elements
             End Set
         End Property
 
-        Public ReadOnly Property LegendBoundingBox As Box
+        Public ReadOnly Property LegendBoundingBox As VelmeMex.Geometry.Box
             Get
                 Return _LegendBoundingBox
             End Get
@@ -501,13 +501,13 @@ Namespace Elements
         ''' P2 is the far corner. With text height 0.1 and 4 lines, the line spacing is 0.17, the
         ''' height 0.68 and the width 2.0.
         ''' </summary>
-        Protected Function GetLegendBoundingBox() As Box
+        Protected Function GetLegendBoundingBox() As VelmeMex.Geometry.Box
             Dim LegendTextSeparation As Double = 1.7 * LegendTextHeightFinal
             Dim LegendHeight As Double = LegendLines * LegendTextSeparation
             Dim P1 As Point = LegendPoint.Polar(Geometry.Angle.DToR(LegendAngle), LegendWidth)
             Dim P2 As Point = P1.Polar(Geometry.Angle.DToR(LegendAngle) + AngularUnits.HalfPI, LegendHeight)
             Dim P3 As Point = LegendPoint.Polar(Geometry.Angle.DToR(LegendAngle) + AngularUnits.HalfPI, LegendHeight)
-            Return Box.FromPoints({P1, P2, P3, LegendPoint})
+            Return VelmeMex.Geometry.Box.FromPoints({P1, P2, P3, LegendPoint})
         End Function
 
         Public Overridable ReadOnly Property LegendLines As Integer
@@ -728,7 +728,7 @@ Namespace Elements
             End Set
         End Property
 
-        Public ReadOnly Property ElementBoundingBox As Box
+        Public ReadOnly Property ElementBoundingBox As VelmeMex.Geometry.Box
             Get
                 Return _ElementBoundingBox
             End Get
@@ -812,7 +812,7 @@ Namespace Elements
                    (IsLegendVisible AndAlso LegendBoundingBox.IsPointInside(p, 0.0))
         End Function
 
-        Public Overrides Function IsInsideSelectionWindow(window As Box) As Boolean
+        Public Overrides Function IsInsideSelectionWindow(window As VelmeMex.Geometry.Box) As Boolean
             Return _ElementBoundingBox.IsInside(window) OrElse
                    (IsLegendVisible AndAlso _LegendBoundingBox.IsInside(window))
         End Function

@@ -125,8 +125,8 @@ Public Class FloorHeatingCover
     ''' Greek and English use category Cat_General; every other language below uses
     ''' Cat_DeveloperOnly.
     ''' </summary>
-    Protected _NameGreek As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Περιγραφή", True, mCategory:="Cat_General")
-    Protected _NameEnglish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("English description", True, mCategory:="Cat_General")
+    Protected _NameGreek As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Περιγραφή", True, Category:="Cat_General")
+    Protected _NameEnglish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("English description", True, Category:="Cat_General")
 
     Public Property NameCzech As String
         Get
@@ -136,7 +136,7 @@ Public Class FloorHeatingCover
             _NameCzech.Value = value
         End Set
     End Property
-    Protected _NameCzech As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Czech description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameCzech As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Czech description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameDanish As String
         Get
@@ -146,7 +146,7 @@ Public Class FloorHeatingCover
             _NameDanish.Value = value
         End Set
     End Property
-    Protected _NameDanish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Danish description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameDanish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Danish description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameDutch As String
         Get
@@ -156,7 +156,7 @@ Public Class FloorHeatingCover
             _NameDutch.Value = value
         End Set
     End Property
-    Protected _NameDutch As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Dutch description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameDutch As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Dutch description", True, Category:="Cat_DeveloperOnly")
 
     ''' <summary>
     ''' Its backing field _NameEnglish is declared next to _NameGreek, not below this property.
@@ -178,7 +178,7 @@ Public Class FloorHeatingCover
             _NameFinnish.Value = value
         End Set
     End Property
-    Protected _NameFinnish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Finnish description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameFinnish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Finnish description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameFrench As String
         Get
@@ -188,7 +188,7 @@ Public Class FloorHeatingCover
             _NameFrench.Value = value
         End Set
     End Property
-    Protected _NameFrench As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("French description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameFrench As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("French description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameGerman As String
         Get
@@ -198,7 +198,7 @@ Public Class FloorHeatingCover
             _NameGerman.Value = value
         End Set
     End Property
-    Protected _NameGerman As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("German description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameGerman As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("German description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameHungarian As String
         Get
@@ -208,7 +208,7 @@ Public Class FloorHeatingCover
             _NameHungarian.Value = value
         End Set
     End Property
-    Protected _NameHungarian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Hungarian description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameHungarian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Hungarian description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameIcelandic As String
         Get
@@ -218,7 +218,7 @@ Public Class FloorHeatingCover
             _NameIcelandic.Value = value
         End Set
     End Property
-    Protected _NameIcelandic As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Icelandic description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameIcelandic As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Icelandic description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameItalian As String
         Get
@@ -228,7 +228,7 @@ Public Class FloorHeatingCover
             _NameItalian.Value = value
         End Set
     End Property
-    Protected _NameItalian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Italian description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameItalian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Italian description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameNorwegian As String
         Get
@@ -238,7 +238,7 @@ Public Class FloorHeatingCover
             _NameNorwegian.Value = value
         End Set
     End Property
-    Protected _NameNorwegian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Norwegian description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameNorwegian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Norwegian description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NamePolish As String
         Get
@@ -248,7 +248,7 @@ Public Class FloorHeatingCover
             _NamePolish.Value = value
         End Set
     End Property
-    Protected _NamePolish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Polish description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NamePolish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Polish description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NamePortuguese As String
         Get
@@ -258,7 +258,7 @@ Public Class FloorHeatingCover
             _NamePortuguese.Value = value
         End Set
     End Property
-    Protected _NamePortuguese As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Portuguese description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NamePortuguese As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Portuguese description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameRomanian As String
         Get
@@ -268,7 +268,7 @@ Public Class FloorHeatingCover
             _NameRomanian.Value = value
         End Set
     End Property
-    Protected _NameRomanian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Romanian description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameRomanian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Romanian description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameRussian As String
         Get
@@ -278,7 +278,7 @@ Public Class FloorHeatingCover
             _NameRussian.Value = value
         End Set
     End Property
-    Protected _NameRussian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Russian description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameRussian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Russian description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameSlovak As String
         Get
@@ -288,7 +288,7 @@ Public Class FloorHeatingCover
             _NameSlovak.Value = value
         End Set
     End Property
-    Protected _NameSlovak As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Slovac description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameSlovak As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Slovac description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameSlovenian As String
         Get
@@ -298,7 +298,7 @@ Public Class FloorHeatingCover
             _NameSlovenian.Value = value
         End Set
     End Property
-    Protected _NameSlovenian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Slovenian description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameSlovenian As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Slovenian description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameSpanish As String
         Get
@@ -308,7 +308,7 @@ Public Class FloorHeatingCover
             _NameSpanish.Value = value
         End Set
     End Property
-    Protected _NameSpanish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Spanish description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameSpanish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Spanish description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameSwedish As String
         Get
@@ -318,7 +318,7 @@ Public Class FloorHeatingCover
             _NameSwedish.Value = value
         End Set
     End Property
-    Protected _NameSwedish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Swedish description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameSwedish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Swedish description", True, Category:="Cat_DeveloperOnly")
 
     Public Property NameTurkish As String
         Get
@@ -328,7 +328,7 @@ Public Class FloorHeatingCover
             _NameTurkish.Value = value
         End Set
     End Property
-    Protected _NameTurkish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Turkish description", True, mCategory:="Cat_DeveloperOnly")
+    Protected _NameTurkish As VelmeMex.DataTypes.TString = New VelmeMex.DataTypes.TString("Turkish description", True, Category:="Cat_DeveloperOnly")
 
 #End Region
 
@@ -357,7 +357,7 @@ Public Class FloorHeatingCover
     ''' constructor are not yet assigned. A field declared after this one would still be Nothing at
     ''' that point.
     ''' </summary>
-    Private _NameSchema As VelmeMex.DataTypes.SchemaInfo = VelmeMex.DataTypes.SchemaInfo.GetSchemaInfo(Me, mVisible:=False, mCategory:=VelmeMex.DataTypes.SchemaInfo.Categories.Cat_General)
+    Private _NameSchema As VelmeMex.DataTypes.SchemaInfo = VelmeMex.DataTypes.SchemaInfo.GetSchemaInfo(Me, mVisible:=False, Category:=VelmeMex.DataTypes.SchemaInfo.Categories.Cat_General)
 
 End Class ' FloorHeatingCover
 

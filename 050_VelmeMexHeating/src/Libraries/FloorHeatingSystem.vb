@@ -127,7 +127,7 @@ Namespace Libraries
                 End Select
             End Set
         End Property
-        Protected _NameGreek As New TString("Ονομα συσκευής", True, SchemaCategory:="Cat_General", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameGreek As New TString("Ονομα συσκευής", True, Category:="Cat_General", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameGreek As String
             Get
                 Return _NameGreek.Value
@@ -136,8 +136,8 @@ Namespace Libraries
                 _NameGreek.Value = value
             End Set
         End Property
-        Protected _NameEnglish As New TString("English equipment name", True, SchemaCategory:="Cat_General", NameSchemaType:=SchemaInfo.PropType.Name)
-        Protected _NameCzech As New TString("Czech equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameEnglish As New TString("English equipment name", True, Category:="Cat_General", PropertyType:=SchemaInfo.PropType.Name)
+        Protected _NameCzech As New TString("Czech equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameCzech As String
             Get
                 Return _NameCzech.Value
@@ -146,7 +146,7 @@ Namespace Libraries
                 _NameCzech.Value = value
             End Set
         End Property
-        Protected _NameDanish As New TString("Danish equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameDanish As New TString("Danish equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameDanish As String
             Get
                 Return _NameDanish.Value
@@ -155,7 +155,7 @@ Namespace Libraries
                 _NameDanish.Value = value
             End Set
         End Property
-        Protected _NameDutch As New TString("Dutch equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameDutch As New TString("Dutch equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameDutch As String
             Get
                 Return _NameDutch.Value
@@ -172,7 +172,7 @@ Namespace Libraries
                 _NameEnglish.Value = value
             End Set
         End Property
-        Protected _NameFinnish As New TString("Finnish equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameFinnish As New TString("Finnish equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameFinnish As String
             Get
                 Return _NameFinnish.Value
@@ -181,7 +181,7 @@ Namespace Libraries
                 _NameFinnish.Value = value
             End Set
         End Property
-        Protected _NameFrench As New TString("French equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameFrench As New TString("French equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameFrench As String
             Get
                 Return _NameFrench.Value
@@ -190,7 +190,7 @@ Namespace Libraries
                 _NameFrench.Value = value
             End Set
         End Property
-        Protected _NameGerman As New TString("German equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameGerman As New TString("German equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameGerman As String
             Get
                 Return _NameGerman.Value
@@ -199,7 +199,7 @@ Namespace Libraries
                 _NameGerman.Value = value
             End Set
         End Property
-        Protected _NameHungarian As New TString("Hungarian equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameHungarian As New TString("Hungarian equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameHungarian As String
             Get
                 Return _NameHungarian.Value
@@ -208,7 +208,7 @@ Namespace Libraries
                 _NameHungarian.Value = value
             End Set
         End Property
-        Protected _NameIcelandic As New TString("Icelandic equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameIcelandic As New TString("Icelandic equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameIcelandic As String
             Get
                 Return _NameIcelandic.Value
@@ -217,7 +217,7 @@ Namespace Libraries
                 _NameIcelandic.Value = value
             End Set
         End Property
-        Protected _NameItalian As New TString("Italian equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameItalian As New TString("Italian equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameItalian As String
             Get
                 Return _NameItalian.Value
@@ -226,7 +226,7 @@ Namespace Libraries
                 _NameItalian.Value = value
             End Set
         End Property
-        Protected _NameNorwegian As New TString("Norwegian equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameNorwegian As New TString("Norwegian equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameNorwegian As String
             Get
                 Return _NameNorwegian.Value
@@ -235,7 +235,7 @@ Namespace Libraries
                 _NameNorwegian.Value = value
             End Set
         End Property
-        Protected _NamePolish As New TString("Polish equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NamePolish As New TString("Polish equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NamePolish As String
             Get
                 Return _NamePolish.Value
@@ -244,7 +244,7 @@ Namespace Libraries
                 _NamePolish.Value = value
             End Set
         End Property
-        Protected _NamePortuguese As New TString("Portuguese equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NamePortuguese As New TString("Portuguese equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NamePortuguese As String
             Get
                 Return _NamePortuguese.Value
@@ -253,7 +253,7 @@ Namespace Libraries
                 _NamePortuguese.Value = value
             End Set
         End Property
-        Protected _NameRomanian As New TString("Romanian equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameRomanian As New TString("Romanian equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameRomanian As String
             Get
                 Return _NameRomanian.Value
@@ -262,7 +262,7 @@ Namespace Libraries
                 _NameRomanian.Value = value
             End Set
         End Property
-        Protected _NameRussian As New TString("Russian equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameRussian As New TString("Russian equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameRussian As String
             Get
                 Return _NameRussian.Value
@@ -271,7 +271,7 @@ Namespace Libraries
                 _NameRussian.Value = value
             End Set
         End Property
-        Protected _NameSlovak As New TString("Slovac equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameSlovak As New TString("Slovac equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameSlovak As String
             Get
                 Return _NameSlovak.Value
@@ -280,7 +280,7 @@ Namespace Libraries
                 _NameSlovak.Value = value
             End Set
         End Property
-        Protected _NameSlovenian As New TString("Slovenian equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameSlovenian As New TString("Slovenian equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameSlovenian As String
             Get
                 Return _NameSlovenian.Value
@@ -289,7 +289,7 @@ Namespace Libraries
                 _NameSlovenian.Value = value
             End Set
         End Property
-        Protected _NameSpanish As New TString("Spanish equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameSpanish As New TString("Spanish equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameSpanish As String
             Get
                 Return _NameSpanish.Value
@@ -298,7 +298,7 @@ Namespace Libraries
                 _NameSpanish.Value = value
             End Set
         End Property
-        Protected _NameSwedish As New TString("Swedish equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameSwedish As New TString("Swedish equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameSwedish As String
             Get
                 Return _NameSwedish.Value
@@ -307,7 +307,7 @@ Namespace Libraries
                 _NameSwedish.Value = value
             End Set
         End Property
-        Protected _NameTurkish As New TString("Turkish equipment name", True, SchemaCategory:="Cat_DeveloperOnly", NameSchemaType:=SchemaInfo.PropType.Name)
+        Protected _NameTurkish As New TString("Turkish equipment name", True, Category:="Cat_DeveloperOnly", PropertyType:=SchemaInfo.PropType.Name)
         Public Property NameTurkish As String
             Get
                 Return _NameTurkish.Value
@@ -388,7 +388,7 @@ Namespace Libraries
                 Return UnitConverter.Convert(Rb, _Rb.ViewUnit, Unit.SpecificHeatResistance)
             End Get
         End Property
-        Private _Rb As New TDoubleU(0.01, Unit.SpecificHeatResistance, "Rλb", "N3", DefaultValue:=0.01)
+        Private _Rb As New TDoubleU(0.01, Unit.SpecificHeatResistance, "Rλb", "N3", Increment:=0.01)
         Public Property Rb As Double 'σε m²*K/W
             Get
                 Return _Rb.Value
@@ -427,7 +427,7 @@ Namespace Libraries
                 _needsCalculation = True
             End Set
         End Property
-        Private _lamda_E As New TDoubleU(Value:=1.2, ValueType:=Unit.WPerK_And_Meter, SchemaName:="λΕ", ViewFormat:="N3", DefaultValue:=0.005)
+        Private _lamda_E As New TDoubleU(Value:=1.2, unit:=Unit.WPerK_And_Meter, symbol:="λΕ", Format:="N3", Increment:=0.005)
         Public ReadOnly Property VA_m As Double 'Depth of screed σε (m)
             Get
                 Dim vaValue = UnitConverter.Convert(VA, _VA.ViewUnit, Unit.Meter)
@@ -437,7 +437,7 @@ Namespace Libraries
                 Return vaValue
             End Get
         End Property
-        Private _VA As New TDoubleU(0.1, Unit.Length, "VA", "N2", MinValue:=0, DefaultValue:=0.05)
+        Private _VA As New TDoubleU(0.1, Unit.Length, "VA", "N2", Min:=0, Increment:=0.05)
         Public Property VA As Double 'Depth of screed σε (m)
             Get
                 Return _VA.Value
@@ -447,7 +447,7 @@ Namespace Libraries
                 _needsCalculation = True
             End Set
         End Property
-        Private _Sins As New TDoubleU(0.03, Unit.Length, "Sins", "N3", MinValue:=0, DefaultValue:=0.005)
+        Private _Sins As New TDoubleU(0.03, Unit.Length, "Sins", "N3", Min:=0, Increment:=0.005)
         Public Property Sins As Double 'Πάχος μόνωσης σε (m)
             Get
                 Return _Sins.Value
@@ -457,7 +457,7 @@ Namespace Libraries
             End Set
         End Property
 
-        Private _lamda_INS As New TDoubleU(Value:=0.035, ValueType:=Unit.WPerK_And_Meter, SchemaName:="λins", ViewFormat:="N3", DefaultValue:=0.005)
+        Private _lamda_INS As New TDoubleU(Value:=0.035, unit:=Unit.WPerK_And_Meter, symbol:="λins", Format:="N3", Increment:=0.005)
         Public Property Lamda_INS As Double 'Thermal Convictivity of the insulation  in (W/m*K)
             Get
                 Return _lamda_INS.Value
@@ -466,7 +466,7 @@ Namespace Libraries
                 _lamda_INS.Value = value
             End Set
         End Property
-        Private _S_WL As New TDoubleU(0.0006, Unit.Length, "Swl", "N4", MinValue:=0, DefaultValue:=0.0001)
+        Private _S_WL As New TDoubleU(0.0006, Unit.Length, "Swl", "N4", Min:=0, Increment:=0.0001)
         Public Property S_WL As Double 'σε (m) Πάχος λεπτού πετάσματος από λαμαρίνα
             Get
                 Return _S_WL.Value
@@ -475,7 +475,7 @@ Namespace Libraries
                 _S_WL.Value = value
             End Set
         End Property
-        Private _lamda_WL As New TDoubleU(Value:=0, ValueType:=Unit.WPerK_And_Meter, SchemaName:="λwl", ViewFormat:="N3", DefaultValue:=0.005)
+        Private _lamda_WL As New TDoubleU(Value:=0, unit:=Unit.WPerK_And_Meter, symbol:="λwl", Format:="N3", Increment:=0.005)
         Public Property Lamda_WL As Double 'Thermal Convictivity of the lamina layer (W/mK)
             Get
                 Return _lamda_WL.Value
@@ -759,7 +759,7 @@ Namespace Libraries
                 Return UnitConverter.Convert(THITA_V, _THITA_V.ViewUnit, Unit.DegreeCelsius)
             End Get
         End Property
-        Private _THITA_V As New TDoubleU(45, Unit.DegreeCelsius, "θv", "N1", DefaultValue:=0.5) 'Water temperature at feed line
+        Private _THITA_V As New TDoubleU(45, Unit.DegreeCelsius, "θv", "N1", Increment:=0.5) 'Water temperature at feed line
         Public Property THITA_V As Double
             Get
                 Return _THITA_V.Value
@@ -774,7 +774,7 @@ Namespace Libraries
                 Return UnitConverter.Convert(THITA_R, _THITA_R.ViewUnit, Unit.DegreeCelsius)
             End Get
         End Property
-        Private _THITA_R As New TDoubleU(40, Unit.DegreeCelsius, "θR", "N1", DefaultValue:=0.5) 'Water temparature at return line
+        Private _THITA_R As New TDoubleU(40, Unit.DegreeCelsius, "θR", "N1", Increment:=0.5) 'Water temparature at return line
         Public Property THITA_R As Double
             Get
                 Return _THITA_R.Value
@@ -789,7 +789,7 @@ Namespace Libraries
                 Return UnitConverter.Convert(THITA_C_out, _THITA_C_out.ViewUnit, Unit.DegreeCelsius)
             End Get
         End Property
-        Private _THITA_C_out As New TDoubleU(23, Unit.DegreeCelsius, "θC,out", "N1", DefaultValue:=0.5) 'Cold water temperature at return line
+        Private _THITA_C_out As New TDoubleU(23, Unit.DegreeCelsius, "θC,out", "N1", Increment:=0.5) 'Cold water temperature at return line
         Public Property THITA_C_out As Double
             Get
                 Return _THITA_C_out.Value
@@ -804,7 +804,7 @@ Namespace Libraries
                 Return UnitConverter.Convert(THITA_C_in, _THITA_C_in.ViewUnit, Unit.DegreeCelsius)
             End Get
         End Property
-        Private _THITA_C_in As New TDoubleU(18, Unit.DegreeCelsius, "θC,in", "N1", DefaultValue:=0.5) 'Cold water temperature at feed line
+        Private _THITA_C_in As New TDoubleU(18, Unit.DegreeCelsius, "θC,in", "N1", Increment:=0.5) 'Cold water temperature at feed line
         Public Property THITA_C_in As Double
             Get
                 Return _THITA_C_in.Value
@@ -826,7 +826,7 @@ Namespace Libraries
                 Return UnitConverter.Convert(THITA_I, _THITA_I.ViewUnit, Unit.DegreeCelsius)
             End Get
         End Property
-        Private _THITA_I As New TDoubleU(20, Unit.DegreeCelsius, "θi", "N1", DefaultValue:=0.5) 'Ambient temperature
+        Private _THITA_I As New TDoubleU(20, Unit.DegreeCelsius, "θi", "N1", Increment:=0.5) 'Ambient temperature
         Public Property THITA_I As Double
             Get
                 Return _THITA_I.Value
@@ -841,7 +841,7 @@ Namespace Libraries
                 Return UnitConverter.Convert(THITA_C_i, _THITA_C_i.ViewUnit, Unit.DegreeCelsius)
             End Get
         End Property
-        Private _THITA_C_i As New TDoubleU(26, Unit.DegreeCelsius, "θC,i", "N1", DefaultValue:=0.5) 'Ambient temperature
+        Private _THITA_C_i As New TDoubleU(26, Unit.DegreeCelsius, "θC,i", "N1", Increment:=0.5) 'Ambient temperature
         Public Property THITA_C_i As Double
             Get
                 Return _THITA_C_i.Value
@@ -896,7 +896,7 @@ Namespace Libraries
                 Return TubeModel.PipeTable.ManufacturerName & " , " & TubeModel.PipeTable.Name & " , " & TubeModel.Name
             End Get
         End Property
-        Private _lamda_R As New TDoubleU(Value:=0, ValueType:=Unit.WPerK_And_Meter, ViewFormat:="N3", DefaultValue:=1)
+        Private _lamda_R As New TDoubleU(Value:=0, unit:=Unit.WPerK_And_Meter, Format:="N3", Increment:=1)
         Public Property Lamda_R As Double 'Thermal Convictivity of the tubes in (W/mK)
             Get
                 Return _lamda_R.Value
@@ -905,7 +905,7 @@ Namespace Libraries
                 _lamda_R.Value = value
             End Set
         End Property
-        Private _lamda_M As New TDoubleU(Value:=0, ValueType:=Unit.WPerK_And_Meter, ViewFormat:="N3", DefaultValue:=1)
+        Private _lamda_M As New TDoubleU(Value:=0, unit:=Unit.WPerK_And_Meter, Format:="N3", Increment:=1)
         Public Property Lamda_M As Double 'Thermal Convictivity of the mortar in (W/mK)
             Get
                 Return _lamda_M.Value
@@ -932,21 +932,21 @@ Namespace Libraries
             End Property
             Private _Units As Object
             Private _FloorSystem As Object
-            Private _Ti As New TDoubleU(0, Unit.DegreeCelsius, "θi", "N1", DefaultValue:=1)
-            Private _VA50_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", DefaultValue:=1)
-            Private _VA50_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
-            Private _VA75_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", DefaultValue:=1)
-            Private _VA75_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
-            Private _VA100_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", DefaultValue:=1)
-            Private _VA100_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
-            Private _VA150_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", DefaultValue:=1)
-            Private _VA150_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
-            Private _VA200_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", DefaultValue:=1)
-            Private _VA200_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
-            Private _VA250_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", DefaultValue:=1)
-            Private _VA250_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
-            Private _VA300_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", DefaultValue:=1)
-            Private _VA300_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
+            Private _Ti As New TDoubleU(0, Unit.DegreeCelsius, "θi", "N1", Increment:=1)
+            Private _VA50_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", Increment:=1)
+            Private _VA50_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
+            Private _VA75_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", Increment:=1)
+            Private _VA75_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
+            Private _VA100_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", Increment:=1)
+            Private _VA100_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
+            Private _VA150_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", Increment:=1)
+            Private _VA150_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
+            Private _VA200_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", Increment:=1)
+            Private _VA200_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
+            Private _VA250_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", Increment:=1)
+            Private _VA250_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
+            Private _VA300_q As New TDoubleU(0, Unit.WPerSquareMeterAndK, "q", "N1", Increment:=1)
+            Private _VA300_TFm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
             Public Sub New()
                 MyBase.New()
             End Sub
@@ -1225,7 +1225,7 @@ Namespace Libraries
             End Get
         End Property
         Private _needsCalculation As Boolean = False
-        Private _qA As New TDoubleU(Value:=100, ValueType:=Unit.WPerSquareMeterAndK, SchemaName:="qH", ViewFormat:="N1", DefaultValue:=1)
+        Private _qA As New TDoubleU(Value:=100, unit:=Unit.WPerSquareMeterAndK, symbol:="qH", Format:="N1", Increment:=1)
         Public Property qA As Double
             Get
                 Return _qA.Value
@@ -1234,7 +1234,7 @@ Namespace Libraries
                 _qA.Value = value
             End Set
         End Property
-        Private _PassThroughPipeHeatOutput As New TDoubleU(10, 101, ViewFormat:="N2", MinValue:=0, MaxValue:=100, DefaultValue:=1)
+        Private _PassThroughPipeHeatOutput As New TDoubleU(10, 101, Format:="N2", Min:=0, Max:=100, Increment:=1)
         Public Property PassThroughPipeHeatOutput As Double
             Get
                 Return _PassThroughPipeHeatOutput.Value
@@ -1252,7 +1252,7 @@ Namespace Libraries
                 _SetPipeHeatOutputPerformance.Value = value
             End Set
         End Property
-        Private _qH As New TDoubleU(Value:=0, ValueType:=Unit.WPerSquareMeterAndK, SchemaName:="qH", ViewFormat:="N1", DefaultValue:=1) 'Heat flow Density
+        Private _qH As New TDoubleU(Value:=0, unit:=Unit.WPerSquareMeterAndK, symbol:="qH", Format:="N1", Increment:=1) 'Heat flow Density
         Public ReadOnly Property qH As Double 'Heat flow Density
             Get
                 Dim vaValue = Units.ConvertToBaseUnit(D_THITA_H, _D_THITA_HUnit)
@@ -1263,7 +1263,7 @@ Namespace Libraries
                 Return mqH
             End Get
         End Property
-        Private _qC As New TDoubleU(Value:=0, ValueType:=Unit.WPerSquareMeterAndK, SchemaName:="qC", ViewFormat:="N1", DefaultValue:=1) 'Heat flow Density
+        Private _qC As New TDoubleU(Value:=0, unit:=Unit.WPerSquareMeterAndK, symbol:="qC", Format:="N1", Increment:=1) 'Heat flow Density
         Public ReadOnly Property qC As Double 'Heat flow Density
             Get
                 Return 0
@@ -1289,7 +1289,7 @@ Namespace Libraries
                 Return mDTI * Bg * (vaValue / mDTI) ^ nG
             End Get
         End Property
-        Private _THITA_Fm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", DefaultValue:=1)
+        Private _THITA_Fm As New TDoubleU(0, Unit.DegreeCelsius, "θFm", "N1", Increment:=1)
         Public ReadOnly Property THITA_Fm As Double
             Get
                 Dim vaValue = Units.ConvertToBaseUnit(D_THITA_H, _D_THITA_HUnit)

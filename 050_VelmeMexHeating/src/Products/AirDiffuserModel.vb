@@ -353,7 +353,7 @@ Namespace Products
             Get
                 ' The order here matches the three groups in ModelTechnicalDataGroupProperties:
                 ' data, noise level, then throw.
-                Return {NameOf(ITechnicalDataRow.Q), NameOf(ITechnicalDataRow.V), NameOf(ITechnicalDataRow.Dpt), NameOf(ITechnicalDataRow.Prefix_LWA), NameOf(ITechnicalDataRow.LWA), NameOf(ITechnicalDataRow.T_02), NameOf(ITechnicalDataRow.T_03), NameOf(ITechnicalDataRow.T_05)}.ToList
+                Return {NameOf(AirDiffuserTechnicalDataRow.Q), NameOf(AirDiffuserTechnicalDataRow.V), NameOf(AirDiffuserTechnicalDataRow.Dpt), NameOf(AirDiffuserTechnicalDataRow.Prefix_LWA), NameOf(AirDiffuserTechnicalDataRow.LWA), NameOf(AirDiffuserTechnicalDataRow.T_02), NameOf(AirDiffuserTechnicalDataRow.T_03), NameOf(AirDiffuserTechnicalDataRow.T_05)}.ToList
             End Get
         End Property
 
@@ -361,9 +361,9 @@ Namespace Products
             Get
                 Dim col As Dictionary(Of String, Color) = Grids.GetGridGroupColorDictionary
                 Dim l As New List(Of TSystem.Triple(Of String, String(), Color))
-                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupModelData", New String() {NameOf(ITechnicalDataRow.Q), NameOf(ITechnicalDataRow.V), NameOf(ITechnicalDataRow.Dpt)}, col("GridGroupModelData")))
-                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupNoiseLevel", New String() {NameOf(ITechnicalDataRow.Prefix_LWA), NameOf(ITechnicalDataRow.LWA)}, col("GridGroupNoiseLevel")))
-                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupThrow", New String() {NameOf(ITechnicalDataRow.T_02), NameOf(ITechnicalDataRow.T_03), NameOf(ITechnicalDataRow.T_05)}, col("GridGroupThrow")))
+                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupModelData", New String() {NameOf(AirDiffuserTechnicalDataRow.Q), NameOf(AirDiffuserTechnicalDataRow.V), NameOf(AirDiffuserTechnicalDataRow.Dpt)}, col("GridGroupModelData")))
+                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupNoiseLevel", New String() {NameOf(AirDiffuserTechnicalDataRow.Prefix_LWA), NameOf(AirDiffuserTechnicalDataRow.LWA)}, col("GridGroupNoiseLevel")))
+                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupThrow", New String() {NameOf(AirDiffuserTechnicalDataRow.T_02), NameOf(AirDiffuserTechnicalDataRow.T_03), NameOf(AirDiffuserTechnicalDataRow.T_05)}, col("GridGroupThrow")))
                 Return l
             End Get
         End Property

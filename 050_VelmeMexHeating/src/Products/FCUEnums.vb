@@ -81,4 +81,22 @@ Namespace Products
         Tw_14_18_Ta_27_19 = 3
     End Enum
 
+    ''' <summary>
+    ''' The unit a fan coil model keeps each kind of rating in, as the unit code its TDoubleU
+    ''' properties take: dimensions in mm, weight in kg, water content in litres, powers in W,
+    ''' air flow in m³/h, water flow in l/h and water pressure drop in kPa.
+    ''' </summary>
+    Public Enum PropertyUnitType
+        Length = VelmeMex.Units.Dimensions.mm
+        Mass = VelmeMex.Units.Weight.kg
+        Volume = VelmeMex.Units.Volume.liter
+        Power = VelmeMex.Units.Power.Watt
+        ElectricPower = VelmeMex.Units.ElectricWatt.W
+        AirFlowRate = VelmeMex.Units.AirFlowRate.m3_per_hour
+        WaterFlowRate = VelmeMex.Units.WaterFlowRate.liters_per_hour
+        WaterPressure = VelmeMex.Units.WaterPressureDrop.kPa
+        SoundPowerLevel = VelmeMex.Units.SoundPowerLevel.dbA
+        SoundPressureLevel = VelmeMex.Units.SoundPressureLevel.dbA
+    End Enum
+
 End Namespace

@@ -424,30 +424,30 @@ Namespace Products
             ' entries. For a nested member, NameOf returns only the last name, such as "Side", so
             ' the "Port1." or "Port2." prefix is added by hand to form the dotted path.
             properties.InsertRange(3, New String() {
-                                   NameOf(Me.AIR_FLOW1), NameOf(Me.AIR_FLOW2), NameOf(Me.AIR_FLOW3),
-                                   NameOf(Me.SoundPowerLevel1), NameOf(Me.SoundPowerLevel2), NameOf(Me.SoundPowerLevel3),
-                                   NameOf(Me.SoundPressureLevel1), NameOf(Me.SoundPressureLevel2), NameOf(Me.SoundPressureLevel3),
-                                   NameOf(Me.Qt_C_min_7_12), NameOf(Me.Qs_C_min_7_12), NameOf(Me.GwCmin_7_12), NameOf(Me.DpCmin_7_12),
-                                   NameOf(Me.Qt_C_med_7_12), NameOf(Me.Qs_C_med_7_12), NameOf(Me.GwCmed_7_12), NameOf(Me.DpCmed_7_12),
-                                   NameOf(Me.Qt_C_max_7_12), NameOf(Me.Qs_C_max_7_12), NameOf(Me.GwCmax_7_12), NameOf(Me.DpCmax_7_12),
-                                   NameOf(Me.Qt_C_min_10_15), NameOf(Me.Qs_C_min_10_15), NameOf(Me.GwCmin_10_15), NameOf(Me.DpCmin_10_15),
-                                   NameOf(Me.Qt_C_med_10_15), NameOf(Me.Qs_C_med_10_15), NameOf(Me.GwCmed_10_15), NameOf(Me.DpCmed_10_15),
-                                   NameOf(Me.Qt_C_max_10_15), NameOf(Me.Qs_C_max_10_15), NameOf(Me.GwCmax_10_15), NameOf(Me.DpCmax_10_15),
-                                   NameOf(Me.QHmin_45_40), NameOf(Me.GwHmin_45_40), NameOf(Me.DpHmin_45_40),
-                                   NameOf(Me.QHmed_45_40), NameOf(Me.GwHmed_45_40), NameOf(Me.DpHmed_45_40),
-                                   NameOf(Me.QHmax_45_40), NameOf(Me.GwHmax_45_40), NameOf(Me.DpHmax_45_40),
-                                   NameOf(Me.QHmin_50_45), NameOf(Me.GwHmin_50_45), NameOf(Me.DpHmin_50_45),
-                                   NameOf(Me.QHmed_50_45), NameOf(Me.GwHmed_50_45), NameOf(Me.DpHmed_50_45),
-                                   NameOf(Me.QHmax_50_45), NameOf(Me.GwHmax_50_45), NameOf(Me.DpHmax_50_45),
-                                   NameOf(Me.QHmin_70_60), NameOf(Me.GwHmin_70_60), NameOf(Me.DpHmin_70_60),
-                                   NameOf(Me.QHmed_70_60), NameOf(Me.GwHmed_70_60), NameOf(Me.DpHmed_70_60),
-                                   NameOf(Me.QHmax_70_60), NameOf(Me.GwHmax_70_60), NameOf(Me.DpHmax_70_60),
-                                   NameOf(Me.Length), NameOf(Me.Height), NameOf(Me.Depth), NameOf(Me.KG), NameOf(Me.WATER_LT),
-                                   "Port1." & NameOf(Me.Port1.Side), "Port1." & NameOf(Me.Port1.X), "Port1." & NameOf(Me.Port1.Y), "Port1." & NameOf(Me.Port1.Z),
-                                   "Port1." & NameOf(Me.Port1.DNViewUnits), "Port1." & NameOf(Me.Port1.DNViewValue), "Port1." & NameOf(Me.Port1.ThreadType),
-                                   "Port2." & NameOf(Me.Port2.Side), "Port2." & NameOf(Me.Port2.X), "Port2." & NameOf(Me.Port2.Y), "Port2." & NameOf(Me.Port2.Z),
-                                   "Port2." & NameOf(Me.Port2.DNViewUnits), "Port2." & NameOf(Me.Port2.DNViewValue), "Port2." & NameOf(Me.Port2.ThreadType),
-                                   NameOf(Me.SpigotInletDistance), NameOf(Me.NoOfSpigotsInlet), NameOf(Me.SpigotOutletDistance), NameOf(Me.NoOfSpigotsOutlet)
+                                   NameOf(FCUModel.AIR_FLOW1), NameOf(FCUModel.AIR_FLOW2), NameOf(FCUModel.AIR_FLOW3),
+                                   NameOf(FCUModel.SoundPowerLevel1), NameOf(FCUModel.SoundPowerLevel2), NameOf(FCUModel.SoundPowerLevel3),
+                                   NameOf(FCUModel.SoundPressureLevel1), NameOf(FCUModel.SoundPressureLevel2), NameOf(FCUModel.SoundPressureLevel3),
+                                   NameOf(FCUModel.Qt_C_min_7_12), NameOf(FCUModel.Qs_C_min_7_12), NameOf(FCUModel.GwCmin_7_12), NameOf(FCUModel.DpCmin_7_12),
+                                   NameOf(FCUModel.Qt_C_med_7_12), NameOf(FCUModel.Qs_C_med_7_12), NameOf(FCUModel.GwCmed_7_12), NameOf(FCUModel.DpCmed_7_12),
+                                   NameOf(FCUModel.Qt_C_max_7_12), NameOf(FCUModel.Qs_C_max_7_12), NameOf(FCUModel.GwCmax_7_12), NameOf(FCUModel.DpCmax_7_12),
+                                   NameOf(FCUModel.Qt_C_min_10_15), NameOf(FCUModel.Qs_C_min_10_15), NameOf(FCUModel.GwCmin_10_15), NameOf(FCUModel.DpCmin_10_15),
+                                   NameOf(FCUModel.Qt_C_med_10_15), NameOf(FCUModel.Qs_C_med_10_15), NameOf(FCUModel.GwCmed_10_15), NameOf(FCUModel.DpCmed_10_15),
+                                   NameOf(FCUModel.Qt_C_max_10_15), NameOf(FCUModel.Qs_C_max_10_15), NameOf(FCUModel.GwCmax_10_15), NameOf(FCUModel.DpCmax_10_15),
+                                   NameOf(FCUModel.QHmin_45_40), NameOf(FCUModel.GwHmin_45_40), NameOf(FCUModel.DpHmin_45_40),
+                                   NameOf(FCUModel.QHmed_45_40), NameOf(FCUModel.GwHmed_45_40), NameOf(FCUModel.DpHmed_45_40),
+                                   NameOf(FCUModel.QHmax_45_40), NameOf(FCUModel.GwHmax_45_40), NameOf(FCUModel.DpHmax_45_40),
+                                   NameOf(FCUModel.QHmin_50_45), NameOf(FCUModel.GwHmin_50_45), NameOf(FCUModel.DpHmin_50_45),
+                                   NameOf(FCUModel.QHmed_50_45), NameOf(FCUModel.GwHmed_50_45), NameOf(FCUModel.DpHmed_50_45),
+                                   NameOf(FCUModel.QHmax_50_45), NameOf(FCUModel.GwHmax_50_45), NameOf(FCUModel.DpHmax_50_45),
+                                   NameOf(FCUModel.QHmin_70_60), NameOf(FCUModel.GwHmin_70_60), NameOf(FCUModel.DpHmin_70_60),
+                                   NameOf(FCUModel.QHmed_70_60), NameOf(FCUModel.GwHmed_70_60), NameOf(FCUModel.DpHmed_70_60),
+                                   NameOf(FCUModel.QHmax_70_60), NameOf(FCUModel.GwHmax_70_60), NameOf(FCUModel.DpHmax_70_60),
+                                   NameOf(FCUModel.Length), NameOf(FCUModel.Height), NameOf(FCUModel.Depth), NameOf(FCUModel.KG), NameOf(FCUModel.WATER_LT),
+                                   "Port1." & NameOf(ModelConnection.Side), "Port1." & NameOf(ModelConnection.X), "Port1." & NameOf(ModelConnection.Y), "Port1." & NameOf(ModelConnection.Z),
+                                   "Port1." & NameOf(ModelConnection.DNViewUnits), "Port1." & NameOf(ModelConnection.DNViewValue), "Port1." & NameOf(ModelConnection.ThreadType),
+                                   "Port2." & NameOf(ModelConnection.Side), "Port2." & NameOf(ModelConnection.X), "Port2." & NameOf(ModelConnection.Y), "Port2." & NameOf(ModelConnection.Z),
+                                   "Port2." & NameOf(ModelConnection.DNViewUnits), "Port2." & NameOf(ModelConnection.DNViewValue), "Port2." & NameOf(ModelConnection.ThreadType),
+                                   NameOf(FCUModel.SpigotInletDistance), NameOf(FCUModel.NoOfSpigotsInlet), NameOf(FCUModel.SpigotOutletDistance), NameOf(FCUModel.NoOfSpigotsOutlet)
                                    })
             Return properties
          End Get
@@ -460,11 +460,11 @@ Namespace Products
       Public Overrides ReadOnly Property ModelHiddenColumnsIfRowsAreZero As List(Of String)
          Get
             Return New List(Of String) From {
-              NameOf(Me.Qt_C_min), NameOf(Me.Qt_C_max), NameOf(Me.Qs_C_min), NameOf(Me.Qs_C_max),
-              NameOf(Me.GwC_7_12), NameOf(Me.DpC_7_12),
-              NameOf(Me.QHmax_50_45), NameOf(Me.QHmin_50_45), NameOf(Me.GwH_50_45), NameOf(Me.DpH_50_45),
-              NameOf(Me.QHmax_70_60), NameOf(Me.QHmin_70_60), NameOf(Me.GwH_70_60), NameOf(Me.DpH_70_60),
-              NameOf(Me.Length), NameOf(Me.Height), NameOf(Me.Depth), NameOf(Me.KG), NameOf(Me.WATER_LT)
+              "Qt_C_min", "Qt_C_max", "Qs_C_min", "Qs_C_max",
+              "GwC_7_12", "DpC_7_12",
+              NameOf(FCUModel.QHmax_50_45), NameOf(FCUModel.QHmin_50_45), "GwH_50_45", "DpH_50_45",
+              NameOf(FCUModel.QHmax_70_60), NameOf(FCUModel.QHmin_70_60), "GwH_70_60", "DpH_70_60",
+              NameOf(FCUModel.Length), NameOf(FCUModel.Height), NameOf(FCUModel.Depth), NameOf(FCUModel.KG), NameOf(FCUModel.WATER_LT)
             }
          End Get
       End Property
@@ -485,79 +485,79 @@ Namespace Products
 
             _GridGroupProperties = New List(Of TSystem.Triple(Of String, String(), Drawing.Color))
             _GridGroupProperties.Add(New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupModels",
-                                     New String() {NameOf(Me.Name), NameOf(Me.CatalogueNo), NameOf(Me.ProductDataSheet), NameOf(Me.UNBOUND_PDFButton), NameOf(Me.UNBOUND_GSearch)},
+                                     New String() {NameOf(FCUModel.Name), NameOf(FCUModel.CatalogueNo), NameOf(FCUModel.ProductDataSheet), "UNBOUND_PDFButton", "UNBOUND_GSearch"},
                                      GridGroupColor("GridGroupModels")))
 
             _GridGroupProperties.Add(New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupFanFlowRate",
-                                     New String() {NameOf(Me.AIR_FLOW1), NameOf(Me.AIR_FLOW2), NameOf(Me.AIR_FLOW3)},
+                                     New String() {NameOf(FCUModel.AIR_FLOW1), NameOf(FCUModel.AIR_FLOW2), NameOf(FCUModel.AIR_FLOW3)},
                                      GridGroupColor("GridGroupFanFlowRate")))
             _GridGroupProperties.Add(New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupSoundPowerLevel",
-                                     New String() {NameOf(Me.SoundPowerLevel1), NameOf(Me.SoundPowerLevel2), NameOf(Me.SoundPowerLevel3)},
+                                     New String() {NameOf(FCUModel.SoundPowerLevel1), NameOf(FCUModel.SoundPowerLevel2), NameOf(FCUModel.SoundPowerLevel3)},
                                      GridGroupColor("GridGroupSoundPowerLevel")))
             _GridGroupProperties.Add(New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupSoundPressureLevel",
-                                     New String() {NameOf(Me.SoundPressureLevel1), NameOf(Me.SoundPressureLevel2), NameOf(Me.SoundPressureLevel3)},
+                                     New String() {NameOf(FCUModel.SoundPressureLevel1), NameOf(FCUModel.SoundPressureLevel2), NameOf(FCUModel.SoundPressureLevel3)},
                                      GridGroupColor("GridGroupSoundPressureLevel")))
 
             ' The min, med and max groups for each cooling set use the same three colours, so 7/12
             ' and 10/15 are told apart only by their group keys.
             If Me.CoolingRatingConditions1 = RatingConditionForCoolingTests.Tw_7_12_Ta_27_19 Then
                _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower7_12_min", New String() {NameOf(Me.Qt_C_min_7_12), NameOf(Me.Qs_C_min_7_12), NameOf(Me.GwCmin_7_12), NameOf(Me.DpCmin_7_12)}, Drawing.Color.PaleTurquoise),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower7_12_med", New String() {NameOf(Me.Qt_C_med_7_12), NameOf(Me.Qs_C_med_7_12), NameOf(Me.GwCmed_7_12), NameOf(Me.DpCmed_7_12)}, Drawing.Color.Turquoise),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower7_12_max", New String() {NameOf(Me.Qt_C_max_7_12), NameOf(Me.Qs_C_max_7_12), NameOf(Me.GwCmax_7_12), NameOf(Me.DpCmax_7_12)}, Drawing.Color.Cyan)
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower7_12_min", New String() {NameOf(FCUModel.Qt_C_min_7_12), NameOf(FCUModel.Qs_C_min_7_12), NameOf(FCUModel.GwCmin_7_12), NameOf(FCUModel.DpCmin_7_12)}, Drawing.Color.PaleTurquoise),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower7_12_med", New String() {NameOf(FCUModel.Qt_C_med_7_12), NameOf(FCUModel.Qs_C_med_7_12), NameOf(FCUModel.GwCmed_7_12), NameOf(FCUModel.DpCmed_7_12)}, Drawing.Color.Turquoise),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower7_12_max", New String() {NameOf(FCUModel.Qt_C_max_7_12), NameOf(FCUModel.Qs_C_max_7_12), NameOf(FCUModel.GwCmax_7_12), NameOf(FCUModel.DpCmax_7_12)}, Drawing.Color.Cyan)
                                        })
             End If
             If Me.CoolingRatingConditions2 = RatingConditionForCoolingTests.Tw_10_15_Ta_27_19 Then
                _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower10_15_min", New String() {NameOf(Me.Qt_C_min_10_15), NameOf(Me.Qs_C_min_10_15), NameOf(Me.GwCmin_10_15), NameOf(Me.DpCmin_10_15)}, Drawing.Color.PaleTurquoise),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower10_15_med", New String() {NameOf(Me.Qt_C_med_10_15), NameOf(Me.Qs_C_med_10_15), NameOf(Me.GwCmed_10_15), NameOf(Me.DpCmed_10_15)}, Drawing.Color.Turquoise),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower10_15_max", New String() {NameOf(Me.Qt_C_max_10_15), NameOf(Me.Qs_C_max_10_15), NameOf(Me.GwCmax_10_15), NameOf(Me.DpCmax_10_15)}, Drawing.Color.Cyan)
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower10_15_min", New String() {NameOf(FCUModel.Qt_C_min_10_15), NameOf(FCUModel.Qs_C_min_10_15), NameOf(FCUModel.GwCmin_10_15), NameOf(FCUModel.DpCmin_10_15)}, Drawing.Color.PaleTurquoise),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower10_15_med", New String() {NameOf(FCUModel.Qt_C_med_10_15), NameOf(FCUModel.Qs_C_med_10_15), NameOf(FCUModel.GwCmed_10_15), NameOf(FCUModel.DpCmed_10_15)}, Drawing.Color.Turquoise),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupCoolingPower10_15_max", New String() {NameOf(FCUModel.Qt_C_max_10_15), NameOf(FCUModel.Qs_C_max_10_15), NameOf(FCUModel.GwCmax_10_15), NameOf(FCUModel.DpCmax_10_15)}, Drawing.Color.Cyan)
                                        })
             End If
 
             If Me.HeatingRatingConditions1 = RatingConditionForHeatingTests.Tw_45_40_Ta_20 Then
                _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower45_40_min", New String() {NameOf(Me.QHmin_45_40), NameOf(Me.GwHmin_45_40), NameOf(Me.DpHmin_45_40)}, Drawing.Color.LightPink),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower45_40_med", New String() {NameOf(Me.QHmed_45_40), NameOf(Me.GwHmed_45_40), NameOf(Me.DpHmed_45_40)}, Drawing.Color.Moccasin),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower45_40_max", New String() {NameOf(Me.QHmax_45_40), NameOf(Me.GwHmax_45_40), NameOf(Me.DpHmax_45_40)}, Drawing.Color.MistyRose)
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower45_40_min", New String() {NameOf(FCUModel.QHmin_45_40), NameOf(FCUModel.GwHmin_45_40), NameOf(FCUModel.DpHmin_45_40)}, Drawing.Color.LightPink),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower45_40_med", New String() {NameOf(FCUModel.QHmed_45_40), NameOf(FCUModel.GwHmed_45_40), NameOf(FCUModel.DpHmed_45_40)}, Drawing.Color.Moccasin),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower45_40_max", New String() {NameOf(FCUModel.QHmax_45_40), NameOf(FCUModel.GwHmax_45_40), NameOf(FCUModel.DpHmax_45_40)}, Drawing.Color.MistyRose)
                                        })
             End If
             If Me.HeatingRatingConditions1 = RatingConditionForHeatingTests.Tw_50_45_Ta_20 Then
                _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_min", New String() {NameOf(Me.QHmin_50_45), NameOf(Me.GwHmin_50_45), NameOf(Me.DpHmin_50_45)}, Drawing.Color.LightPink),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_med", New String() {NameOf(Me.QHmed_50_45), NameOf(Me.GwHmed_50_45), NameOf(Me.DpHmed_50_45)}, Drawing.Color.Moccasin),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_max", New String() {NameOf(Me.QHmax_50_45), NameOf(Me.GwHmax_50_45), NameOf(Me.DpHmax_50_45)}, Drawing.Color.MistyRose)
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_min", New String() {NameOf(FCUModel.QHmin_50_45), NameOf(FCUModel.GwHmin_50_45), NameOf(FCUModel.DpHmin_50_45)}, Drawing.Color.LightPink),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_med", New String() {NameOf(FCUModel.QHmed_50_45), NameOf(FCUModel.GwHmed_50_45), NameOf(FCUModel.DpHmed_50_45)}, Drawing.Color.Moccasin),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_max", New String() {NameOf(FCUModel.QHmax_50_45), NameOf(FCUModel.GwHmax_50_45), NameOf(FCUModel.DpHmax_50_45)}, Drawing.Color.MistyRose)
                                        })
             End If
             ' Slot 2 is also checked for 50/45, so the same 50/45 groups can come from either
             ' heating slot.
             If Me.HeatingRatingConditions2 = RatingConditionForHeatingTests.Tw_50_45_Ta_20 Then
                _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_min", New String() {NameOf(Me.QHmin_50_45), NameOf(Me.GwHmin_50_45), NameOf(Me.DpHmin_50_45)}, Drawing.Color.LightPink),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_med", New String() {NameOf(Me.QHmed_50_45), NameOf(Me.GwHmed_50_45), NameOf(Me.DpHmed_50_45)}, Drawing.Color.Moccasin),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_max", New String() {NameOf(Me.QHmax_50_45), NameOf(Me.GwHmax_50_45), NameOf(Me.DpHmax_50_45)}, Drawing.Color.MistyRose)
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_min", New String() {NameOf(FCUModel.QHmin_50_45), NameOf(FCUModel.GwHmin_50_45), NameOf(FCUModel.DpHmin_50_45)}, Drawing.Color.LightPink),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_med", New String() {NameOf(FCUModel.QHmed_50_45), NameOf(FCUModel.GwHmed_50_45), NameOf(FCUModel.DpHmed_50_45)}, Drawing.Color.Moccasin),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower50_45_max", New String() {NameOf(FCUModel.QHmax_50_45), NameOf(FCUModel.GwHmax_50_45), NameOf(FCUModel.DpHmax_50_45)}, Drawing.Color.MistyRose)
                                        })
             End If
             If Me.HeatingRatingConditions2 = RatingConditionForHeatingTests.Tw_70_60_Ta_20 Then
                _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower70_60_min", New String() {NameOf(Me.QHmin_70_60), NameOf(Me.GwHmin_70_60), NameOf(Me.DpHmin_70_60)}, Drawing.Color.Moccasin),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower70_60_med", New String() {NameOf(Me.QHmed_70_60), NameOf(Me.GwHmed_70_60), NameOf(Me.DpHmed_70_60)}, Drawing.Color.LightPink),
-                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower70_60_max", New String() {NameOf(Me.QHmax_70_60), NameOf(Me.GwHmax_70_60), NameOf(Me.DpHmax_70_60)}, Drawing.Color.MistyRose)
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower70_60_min", New String() {NameOf(FCUModel.QHmin_70_60), NameOf(FCUModel.GwHmin_70_60), NameOf(FCUModel.DpHmin_70_60)}, Drawing.Color.Moccasin),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower70_60_med", New String() {NameOf(FCUModel.QHmed_70_60), NameOf(FCUModel.GwHmed_70_60), NameOf(FCUModel.DpHmed_70_60)}, Drawing.Color.LightPink),
+                                             New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHeatingPower70_60_max", New String() {NameOf(FCUModel.QHmax_70_60), NameOf(FCUModel.GwHmax_70_60), NameOf(FCUModel.DpHmax_70_60)}, Drawing.Color.MistyRose)
                                        })
             End If
 
             _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                          New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupDimensions", New String() {NameOf(Me.Height), NameOf(Me.Length), NameOf(Me.Depth), NameOf(Me.kg), NameOf(Me.WATER_LT)}, GridGroupColor("GridGroupDimensions")),
-                                          New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupWInlet", New String() {"Port1." & NameOf(Me.Port1.Side), "Port1." & NameOf(Me.Port1.X), "Port1." & NameOf(Me.Port1.Y), "Port1." & NameOf(Me.Port1.Z), "Port1." & NameOf(Me.Port1.DNViewUnits), "Port1." & NameOf(Me.Port1.DNViewValue), "Port1." & NameOf(Me.Port1.ThreadType)}, GridGroupColor("GridGroupWInlet")),
-                                          New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupWOutlet", New String() {"Port2." & NameOf(Me.Port2.Side), "Port2." & NameOf(Me.Port2.X), "Port2." & NameOf(Me.Port2.Y), "Port2." & NameOf(Me.Port2.Z), "Port2." & NameOf(Me.Port2.DNViewUnits), "Port2." & NameOf(Me.Port2.DNViewValue), "Port2." & NameOf(Me.Port2.ThreadType)}, GridGroupColor("GridGroupWOutlet"))
+                                          New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupDimensions", New String() {NameOf(FCUModel.Height), NameOf(FCUModel.Length), NameOf(FCUModel.Depth), NameOf(FCUModel.kg), NameOf(FCUModel.WATER_LT)}, GridGroupColor("GridGroupDimensions")),
+                                          New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupWInlet", New String() {"Port1." & NameOf(ModelConnection.Side), "Port1." & NameOf(ModelConnection.X), "Port1." & NameOf(ModelConnection.Y), "Port1." & NameOf(ModelConnection.Z), "Port1." & NameOf(ModelConnection.DNViewUnits), "Port1." & NameOf(ModelConnection.DNViewValue), "Port1." & NameOf(ModelConnection.ThreadType)}, GridGroupColor("GridGroupWInlet")),
+                                          New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupWOutlet", New String() {"Port2." & NameOf(ModelConnection.Side), "Port2." & NameOf(ModelConnection.X), "Port2." & NameOf(ModelConnection.Y), "Port2." & NameOf(ModelConnection.Z), "Port2." & NameOf(ModelConnection.DNViewUnits), "Port2." & NameOf(ModelConnection.DNViewValue), "Port2." & NameOf(ModelConnection.ThreadType)}, GridGroupColor("GridGroupWOutlet"))
                                           })
 
             ' Only HasPlenumBox is checked here, not the recess mounting tested by IsDuctedUnit. A
             ' unit of another type with the flag set still gets the spigot groups.
             If Me.HasPlenumBox Then
                _GridGroupProperties.AddRange(New List(Of TSystem.Triple(Of String, String(), Drawing.Color)) From {
-                                               New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupInletPlenumDimensions", New String() {NameOf(Me.SpigotInletDistance), NameOf(Me.NoOfSpigotsInlet)}, GridGroupColor("GridGroupDimensions")),
-                                               New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupOutletPlenumDimensions", New String() {NameOf(Me.SpigotOutletDistance), NameOf(Me.NoOfSpigotsOutlet)}, GridGroupColor("GridGroupDimensions"))
+                                               New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupInletPlenumDimensions", New String() {NameOf(FCUModel.SpigotInletDistance), NameOf(FCUModel.NoOfSpigotsInlet)}, GridGroupColor("GridGroupDimensions")),
+                                               New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupOutletPlenumDimensions", New String() {NameOf(FCUModel.SpigotOutletDistance), NameOf(FCUModel.NoOfSpigotsOutlet)}, GridGroupColor("GridGroupDimensions"))
                   })
             End If
 
@@ -574,10 +574,10 @@ Namespace Products
       Public ReadOnly Property ConnectionProperties() As String() Implements IModelWithConnections.ConnectionProperties
          Get
             Return New String() {
-           NameOf(Me.Port1),
-           NameOf(Me.Port2),
-           NameOf(Me.PLENUM_INLET_Spigot1),
-           NameOf(Me.PLENUM_OUTLET_Spigot1)
+           NameOf(FCUModel.Port1),
+           NameOf(FCUModel.Port2),
+           "PLENUM_INLET_Spigot1",
+           "PLENUM_OUTLET_Spigot1"
            }
          End Get
       End Property

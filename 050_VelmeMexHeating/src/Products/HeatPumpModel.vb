@@ -25,7 +25,7 @@ Imports VectorDraw.Serialize
 
 Namespace Products
 Public Class HeatPumpModel
-    Inherits Model
+    Inherits VelmeMex.Products.Model
 
     Public Sub New()
 

@@ -108,7 +108,7 @@ Namespace Reports
                 .AddCell(Ustr, _doc.GetStyle("SmallUnit"), Nothing)
 
                 .AddCell(_strings.LocalizedString("%%Description%%"), Nothing, Document.ReportTableHeaderColor)
-                .AddCell(conType.Name, nColumnSpan:=3)
+                .AddCell(conType.Name, colspan:=3)
 
                 .AddCell(_strings.LocalizedString("%%Thickness%%"), Nothing, Document.ReportTableHeaderColor)
                 .AddCell(Util.Val(conType, "Thickness"), _doc.GetStyle("Small"))
@@ -117,7 +117,7 @@ Namespace Reports
                 .AddCell(Util.Val(conType, "Weight"), _doc.GetStyle("SmallUnit"))
 
                 .AddCell(_strings.LocalizedString("%%HeatCapacity%%"), Nothing, Document.ReportTableHeaderColor)
-                .AddCell(Util.Val(conType, "Cm"), _doc.GetStyle("SmallUnit"), Nothing, nColumnSpan:=3)
+                .AddCell(Util.Val(conType, "Cm"), _doc.GetStyle("SmallUnit"), Nothing, colspan:=3)
 
             End With
             Return body1Table
@@ -142,20 +142,20 @@ Namespace Reports
                         ConstructionType.UMaxRestrictionsCategory.Ground_connected_walls,
                         ConstructionType.UMaxRestrictionsCategory.WallAgainstUnheatedZone
 
-                        .AddCell(_strings.LocalizedString("%%Caption1a%%"), nColumnSpan:=8)
+                        .AddCell(_strings.LocalizedString("%%Caption1a%%"), colspan:=8)
 
                     Case ConstructionType.UMaxRestrictionsCategory.Roofs_5_3_2,
                         ConstructionType.UMaxRestrictionsCategory.Floor_5_3_3,
                         ConstructionType.UMaxRestrictionsCategory.Windows_8_4_2
 
-                        .AddCell(_strings.LocalizedString("%%Caption1b%%"), nColumnSpan:=8)
+                        .AddCell(_strings.LocalizedString("%%Caption1b%%"), colspan:=8)
                     Case Else
-                        .AddCell(_strings.LocalizedString("%%Caption1b%%"), nColumnSpan:=8)
+                        .AddCell(_strings.LocalizedString("%%Caption1b%%"), colspan:=8)
                 End Select
 
-                .AddCell(_strings.LocalizedString("%%AA%%"), nRowSpan:=3)
-                .AddCell(_strings.LocalizedString("%%TableCode%%"), nRowSpan:=3)
-                .AddCell(_strings.LocalizedString("%%CTDescription%%"), nRowSpan:=3)
+                .AddCell(_strings.LocalizedString("%%AA%%"), rowSpan:=3)
+                .AddCell(_strings.LocalizedString("%%TableCode%%"), rowSpan:=3)
+                .AddCell(_strings.LocalizedString("%%CTDescription%%"), rowSpan:=3)
 
                 .AddCells({_strings.LocalizedString("%%SpecialHeat%%"), _strings.LocalizedString("%%Density%%"),
                      _strings.LocalizedString("%%Thickness%%"), _strings.LocalizedString("%%ThermalConductivity%%"), _strings.LocalizedString("%%ThermalResistivity%%")})
@@ -183,7 +183,7 @@ Namespace Reports
 
                 ' The totals row spans 3 columns and adds 5 cells, which lines up with the 8
                 ' header columns.
-                .AddCell(_strings.LocalizedString("%%Total%%"), _doc.GetStyle("SmallValue"), Nothing, nColumnSpan:=3)
+                .AddCell(_strings.LocalizedString("%%Total%%"), _doc.GetStyle("SmallValue"), Nothing, colspan:=3)
                 .AddCell("", _doc.GetStyle("SmallValue"), Document.ReportTableHeaderColor)
                 .AddCell("", _doc.GetStyle("SmallValue"), Document.ReportTableHeaderColor)
                 .AddCell(tol.ToString("N3"))
@@ -193,7 +193,7 @@ Namespace Reports
                 ' The right-hand value is the type's own U, not 1/RTol. With layers of R 0.1250
                 ' and 0.5000, the middle term reads 1/0.6250.
                 Ustr = "U = 1/ " & SpecialCharacter.Insert(Symbol.Sigma) & "R<sub>i</sub> = 1/" & RTol.ToString("N4") & " = " & Ustr
-                .AddCell(Ustr, _doc.GetStyle("SmallLabel"), Nothing, nColumnSpan:=8, nRowSpan:=2)
+                .AddCell(Ustr, _doc.GetStyle("SmallLabel"), Nothing, colspan:=8, rowSpan:=2)
             End With
 
             Return body2Table

@@ -115,10 +115,10 @@ Namespace Reports
 
         End Sub
 
-        Private Function GetBody1Table(sDate As String) As Table
+        Private Function GetBody1Table(sDate As String) As VelmeMex.Documents.Table
 
             ' Relative column widths: 30 for the label and 70 for the value, adding up to 100.
-            Dim t As New Table(Me.PageNetWidth, New Single() {30, 70})
+            Dim t As New VelmeMex.Documents.Table(Me.PageNetWidth, New Single() {30, 70})
             With t
                 ' The header cell spans both columns and one row.
                 .AddCell(_strings.LocalizedString("%%ProjectInformation%%"), _doc.GetStyle("HeaderLarge"), Documents.Document.ReportTableHeaderColor, , , 2, 1)
@@ -135,12 +135,12 @@ Namespace Reports
             Return t
         End Function
 
-        Private Function GetBody2Table() As Table
+        Private Function GetBody2Table() As VelmeMex.Documents.Table
 
             ' Each engineer's block fills five rows, and each row's column spans add up to 6:
             ' 1+1+4, 1+5, 1+3+1+1, 1+3+1+1, 1+5. If a row's spans stop adding to 6, the cells
             ' after it shift into the wrong rows.
-            Dim t As New Table(Me.PageNetWidth, New Single() {12, 34, 12, 17, 8, 17})
+            Dim t As New VelmeMex.Documents.Table(Me.PageNetWidth, New Single() {12, 34, 12, 17, 8, 17})
             With t
                 .AddCell(_strings.LocalizedString("%%Engineers%%"), _doc.GetStyle("HeaderLarge"), Documents.Document.ReportTableHeaderColor, , , 6, 1)
 
@@ -172,9 +172,9 @@ Namespace Reports
             Return t
         End Function
 
-        Private Function GetBody3Table() As Table
+        Private Function GetBody3Table() As VelmeMex.Documents.Table
 
-            Dim t As New Table(Me.PageNetWidth, New Single() {30, 70})
+            Dim t As New VelmeMex.Documents.Table(Me.PageNetWidth, New Single() {30, 70})
             With t
                 .AddCell(_strings.LocalizedString("%%Client%%"), _doc.GetStyle("HeaderLarge"), Documents.Document.ReportTableHeaderColor, , , 2, 1)
 
@@ -190,10 +190,10 @@ Namespace Reports
             Return t
         End Function
 
-        Private Function GetBody4Table() As Table
+        Private Function GetBody4Table() As VelmeMex.Documents.Table
 
             ' Four columns: description, symbol, value and unit. The widths add up to 100.
-            Dim t As New Table(Me.PageNetWidth, New Single() {55, 15, 15, 15})
+            Dim t As New VelmeMex.Documents.Table(Me.PageNetWidth, New Single() {55, 15, 15, 15})
             With t
                 .AddCell(_strings.LocalizedString("%%DesignTemperatures%%"), _doc.GetStyle("HeaderLarge"), Documents.Document.ReportTableHeaderColor, , , 4, 1)
 
@@ -209,9 +209,9 @@ Namespace Reports
             Return t
         End Function
 
-        Private Function GetBody5Table() As Table
+        Private Function GetBody5Table() As VelmeMex.Documents.Table
 
-            Dim t As New Table(Me.PageNetWidth, New Single() {55, 15, 15, 15})
+            Dim t As New VelmeMex.Documents.Table(Me.PageNetWidth, New Single() {55, 15, 15, 15})
             With t
                 .AddCell(_strings.LocalizedString("%%BuildingData%%"), _doc.GetStyle("HeaderLarge"), Documents.Document.ReportTableHeaderColor, , , 4, 1)
 
@@ -228,9 +228,9 @@ Namespace Reports
             Return t
         End Function
 
-        Private Function GetBody6Table() As Table
+        Private Function GetBody6Table() As VelmeMex.Documents.Table
 
-            Dim t As New Table(Me.PageNetWidth, New Single() {55, 15, 15, 15})
+            Dim t As New VelmeMex.Documents.Table(Me.PageNetWidth, New Single() {55, 15, 15, 15})
             With t
                 .AddCell(_strings.LocalizedString("%%HydrolicCalculations%%"), _doc.GetStyle("HeaderLarge"), Documents.Document.ReportTableHeaderColor, , , 4, 1)
 
@@ -256,7 +256,7 @@ Namespace Reports
         ''' Each call adds exactly one four-cell row. It must only be used on four-column tables, or
         ''' later cells fall out of alignment.
         ''' </summary>
-        Private Sub AddFourColumnsRow(table As Table, text As String, symbol As String, value As String, unit As String)
+        Private Sub AddFourColumnsRow(table As VelmeMex.Documents.Table, text As String, symbol As String, value As String, unit As String)
             With table
                 .AddCell(text, _doc.GetStyle("SmallLabel"), , Documents.Style.HorizontalAlignments.Left, , 1, 1)
                 .AddCell(symbol, _doc.GetStyle("SmallSymbol"), , Documents.Style.HorizontalAlignments.Center, , 1, 1)
@@ -269,7 +269,7 @@ Namespace Reports
         ''' Each call adds exactly one two-cell row, with both cells left-aligned. It must only be
         ''' used on two-column tables.
         ''' </summary>
-        Private Sub AddTwoColumnsRow(table As Table, text As String, symbol As String)
+        Private Sub AddTwoColumnsRow(table As VelmeMex.Documents.Table, text As String, symbol As String)
             With table
                 .AddCell(text, _doc.GetStyle("SmallLabel"), , Documents.Style.HorizontalAlignments.Left, , 1, 1)
                 .AddCell(symbol, _doc.GetStyle("SmallSymbol"), , Documents.Style.HorizontalAlignments.Left, , 1, 1)

@@ -41,7 +41,7 @@ Public Class AirDiffuserTool
     Private ReadOnly _vd As vdFramedControl
     Private document As vdDocument
     Private ReadOnly ActiveProject As HeatingProject
-    Private ReadOnly _statusLabel As Label
+    Private ReadOnly _statusLabel As System.Windows.Forms.Label
 
     Private _contextMenu As ContextMenuStrip
     Private _cmArrow As ToolStripMenuItem

@@ -68,7 +68,7 @@ Namespace Tools
 		Private ReadOnly ActiveProject As HeatingProject
 		Private ReadOnly MyBuilding As Architectural.Elements.Building
 		
-		Private ReadOnly _StatusLabel As Label
+		Private ReadOnly _StatusLabel As System.Windows.Forms.Label
 		Private ReadOnly _Tooltip As Architectural.UI.Tooltip
 		
 		Private ReadOnly _MouseCursor As CursorType = CursorType.InsertHeatEmitter
@@ -230,7 +230,7 @@ Namespace Tools
 		''' <summary>
 		''' Type is assigned first because DefaultModel and GetToolset both read it.
 		''' </summary>
-		Public Sub New(vd As vdFramedControl, Project As HeatingProject, Type As ElementType, StatusLabel As Label,
+		Public Sub New(vd As vdFramedControl, Project As HeatingProject, Type As ElementType, StatusLabel As System.Windows.Forms.Label,
 			       ToolTip As Architectural.UI.Tooltip)
 			Me.Type = Type
 			_Vd = vd

@@ -39,7 +39,7 @@ Public Class HeatRecoveryVentilatorTool
     Private document As vdDocument
 
     Private ReadOnly ActiveProject As HeatingProject
-    Private ReadOnly _statusLabel As Label
+    Private ReadOnly _statusLabel As System.Windows.Forms.Label
 
     Private _contextMenu As ContextMenuStrip
     Private _cmArrow As ToolStripMenuItem

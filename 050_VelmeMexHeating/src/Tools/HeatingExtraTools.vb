@@ -31,7 +31,7 @@ Namespace Tools
 
         Private _project As HeatingProject
         Private _Language As String
-        Private _StatusLabel As Label
+        Private _StatusLabel As System.Windows.Forms.Label
         Private _VDControl As vdFramedControl
         Private _VDControl3D As VectorDraw.Professional.Control.VectorDrawBaseControl
         Private _Translations As New Dictionary(Of String, Dictionary(Of String, String))
@@ -130,7 +130,7 @@ Namespace Tools
 
             ' The image name comes from the product manager for this category, so the button shows
             ' the same symbol as the product category.
-            Dim Mkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.HeatPump_Mono)
+            Dim Mkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.HeatPump_Mono)
             ' The first argument is the tool key, and the image name is passed to both image
             ' slots, so the button looks the same in either state.
             GroupHeatGenerators.Tools.Add(New StateButton("HeatPumpMonoTool", "", _Strings.LocalizedString("Tool_HeatPumpMono"), Mkod, Mkod))
@@ -140,10 +140,10 @@ Namespace Tools
             Dim SPkod = "common\heatpump_split_16.png"
             GroupHeatGenerators.Tools.Add(New StateButton("HeatPumpSplitTool", "", _Strings.LocalizedString("Tool_HeatPumpSplit"), SPkod, SPkod))
 
-            Dim Bkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.BoilerCond)
+            Dim Bkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.BoilerCond)
             GroupHeatGenerators.Tools.Add(New StateButton("WallhungBoilerTool", "", _Strings.LocalizedString("Tool_WallhungBoiler"), Bkod, Bkod))
 
-            Dim BStdkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.BoilerStandar)
+            Dim BStdkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.BoilerStandar)
             GroupHeatGenerators.Tools.Add(New StateButton("HeatingBoilerTool", "", _Strings.LocalizedString("Tool_HeatingBoiler"), BStdkod, BStdkod))
 
             ' Only some groups set a layout direction; groups that leave it unset keep the
@@ -155,16 +155,16 @@ Namespace Tools
         Private Function GetBoilerRoomGroup() As RibbonGroup
             Dim GroupApparatus As RibbonGroup = New RibbonGroup("GroupApparatus", _Strings.LocalizedString("GroupBoilerRoom"))
 
-            Dim Kod = VelmeMex.Products.Manager.Instance.ImageName(Categories.Manifold_Standar)
+            Dim Kod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Manifold_Standar)
             GroupApparatus.Tools.Add(New StateButton("MainManifoldTool", "", _Strings.LocalizedString("Tool_MainManifold"), Kod, Kod))
 
             Dim Custom = "common\custom_collector_boiler_room_16.png"
             GroupApparatus.Tools.Add(New StateButton("CustomManifoldTool", "", _Strings.LocalizedString("Tool_CustomManifold"), Custom, Custom))
 
-            Dim Pkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.Pump)
+            Dim Pkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Pump)
             GroupApparatus.Tools.Add(New StateButton("PumpTool", "", _Strings.LocalizedString("Tool_Pump"), Pkod, Pkod))
 
-            Dim BTankkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.BufferTank)
+            Dim BTankkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.BufferTank)
             ' This caption comes from a two-language pair through SimpleLocalization rather than
             ' from _Strings.
             GroupApparatus.Tools.Add(New StateButton("BufferTankTool", "", SimpleLocalization.L("Buffer tank", "Δοχείο αδράνειας"), BTankkod, BTankkod))
@@ -176,13 +176,13 @@ Namespace Tools
         Private Function GetHeatEmittersGroup() As RibbonGroup
             Dim GroupHeatEmitters As RibbonGroup = New RibbonGroup("GroupHeatEmitters", _Strings.LocalizedString("GroupHeatEmitters"))
 
-            Dim Rkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.Radiator)
+            Dim Rkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Radiator)
             GroupHeatEmitters.Tools.Add(New StateButton("RadiatorTool", "", _Strings.LocalizedString("Tool_Radiator"), Rkod, Rkod))
 
-            Dim FCUkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.FCU)
+            Dim FCUkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.FCU)
             GroupHeatEmitters.Tools.Add(New StateButton("FCUTool", "", _Strings.LocalizedString("Tool_FCU"), FCUkod, FCUkod))
 
-            Dim DHWkod = VelmeMex.Products.Manager.Instance.ImageName(Categories.DHW_Boiler)
+            Dim DHWkod = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.DHW_Boiler)
             GroupHeatEmitters.Tools.Add(New StateButton("DHWBoilerTool", "", _Strings.LocalizedString("Tool_DHWBoiler"), DHWkod, DHWkod))
 
             Dim HFloorkod = "heating\floorheating_16.png"
@@ -197,13 +197,13 @@ Namespace Tools
             ' through _Strings, so they stay the same whatever _Language is.
             Dim GroupDXAirConditioners As RibbonGroup = New RibbonGroup("GroupDXAirConditioners", "DX")
 
-            Dim Symbol = VelmeMex.Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_Split)
+            Dim Symbol = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.AirCond_DirectExpansion_Split)
             GroupDXAirConditioners.Tools.Add(New StateButton("DXAirConditionerSplitTool", "", "Split κλιματιστικό απευθείας εκτόνωσης (DX)", Symbol, Symbol))
 
-            Symbol = VelmeMex.Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_OutDoorUnit)
+            Symbol = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.AirCond_DirectExpansion_OutDoorUnit)
             GroupDXAirConditioners.Tools.Add(New StateButton("DXAirConditionerOutDoorTool", "", "Εξωτερική μονάδα κλιματιστικού απευθείας εκτόνωσης (DX)", Symbol, Symbol))
 
-            Symbol = VelmeMex.Products.Manager.Instance.ImageName(Categories.AirCond_DirectExpansion_InDoorUnit)
+            Symbol = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.AirCond_DirectExpansion_InDoorUnit)
             GroupDXAirConditioners.Tools.Add(New StateButton("DXAirConditionerInDoorTool", "", "Εσωτερική μονάδα κλιματιστικού απευθείας εκτόνωσης (DX)", Symbol, Symbol))
 
             ' No layout direction is set here, so this group keeps the RibbonGroup default.
@@ -257,11 +257,11 @@ Namespace Tools
             End Set
         End Property
 
-        Property StatusLabel As Label Implements IEditingTools.StatusLabel
+        Property StatusLabel As System.Windows.Forms.Label Implements IEditingTools.StatusLabel
             Get
                 Return _StatusLabel
             End Get
-            Set(value As Label)
+            Set(value As System.Windows.Forms.Label)
                 _StatusLabel = value
             End Set
         End Property

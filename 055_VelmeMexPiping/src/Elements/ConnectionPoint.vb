@@ -174,12 +174,18 @@ Namespace Elements
         Enum Pairing
             [Single]
             Paired
+            ''' <summary>Other names: a double point is a paired one; a flow pipe's point stands alone.</summary>
+            [Double] = Paired
+            FlowPipe = [Single]
         End Enum
 
         Enum Status
             Unconnected
             Connected
             Indifferent
+            ''' <summary>Other names: a free point is unconnected, an assigned one connected.</summary>
+            Free = Unconnected
+            Assigned = Connected
         End Enum
 
         Public ReadOnly Property IsSupplyReturn As Boolean

@@ -447,6 +447,33 @@ Namespace Products
             Return result
         End Function
 
+        ''' <summary>
+        ''' The port's 3D stub without the flow arrow: a short cylinder (2 cm, converted to
+        ''' lengthUnit) at the port's point, out along its direction, as thick as the port's size
+        ''' (the outer diameter of its threaded fitting when threaded, else the thread's pitch
+        ''' diameter; 2 cm when the size gives none). In the assembly view the stub is twice as
+        ''' long, so the part it takes shows. Drawn in the port's vector colour, grey when it has none.
+        ''' </summary>
+        Public Function GetSketch3D_WithoutArrow(doc As VectorDraw.Professional.vdObjects.vdDocument, lengthUnit As Integer, curveResolution As Integer,
+                                                 assemblyView As Boolean, Optional threaded As Boolean = False) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            Dim result As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            If Me.Point Is Nothing Then Return result
+            Dim s As Double = 1
+            If lengthUnit > 0 AndAlso lengthUnit <> Units.Length.meter Then s = Units.UnitConverter.Convert(1.0, Units.Length.meter, lengthUnit)
+            Dim fittingDiameter As Double = 0
+            Dim diameter As Double = 0
+            If ModelConnection IsNot Nothing Then diameter = Sketches.CommonSketches.Thread_Pitch_Diameter_AND_More(ModelConnection, , , fittingDiameter)
+            If threaded AndAlso fittingDiameter > 0 Then diameter = fittingDiameter
+            If diameter <= 0 Then diameter = 0.02
+            Dim length = If(assemblyView, 0.04, 0.02)
+            Dim dir = UnitVector()
+            Dim color = If(VectorColor.IsEmpty OrElse VectorColor.A = 0, Drawing.Color.Gray, VectorColor)
+            Dim place As Matrix = RotationBetween(New Vector(0, 0, 1), dir)
+            place.Multiply(TranslationMatrix(Me.Point.X * s, Me.Point.Y * s, Me.Point.Z * s))
+            result.AddRange(Drawings.CommonSketches.GetTruncatedConeFigures(doc, diameter * s, diameter * s, length * s, color, System.Math.Max(3, curveResolution), place))
+            Return result
+        End Function
+
         Friend Function UnitVector() As Vector
             If _DirectionVector Is Nothing Then Return New Vector(0, 0, 1)
             Dim v As New Vector(_DirectionVector.ToPoint.X - _DirectionVector.FromPoint.X,

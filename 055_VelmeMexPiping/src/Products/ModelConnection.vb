@@ -591,6 +591,8 @@ Public Class ModelConnection
         None = 0
         Male = 1
         Female = 2
+        ''' <summary>A plain rounded end with no thread.</summary>
+        Rounded = 3
     End Enum
     Public Enum ThreadStandard
         None = 0
@@ -699,9 +701,9 @@ Public Class ModelConnection
         _DN_Enum.Value = DNEnumaration
     End Sub
     ''' <summary>
-    ''' Angle, Height and Radius keep their field defaults.
+    ''' Angle, Height and Radius keep their field defaults. Sizes default to pipe threads (ISO 228).
     ''' </summary>
-    Public Sub New(ByVal side As Sides, ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal DNEnumaration As Integer, ByVal dnUnits As PipeDNViewUnits, ByVal threadtype As TypeOfThread)
+    Public Sub New(ByVal side As Sides, ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal DNEnumaration As Integer, Optional ByVal dnUnits As PipeDNViewUnits = PipeDNViewUnits.ISO_228, Optional ByVal threadtype As TypeOfThread = TypeOfThread.None)
         Me.Side = side
         Me.X = x
         Me.Y = y
@@ -1736,6 +1738,9 @@ Public Class ModelConnection
         Alum_Spiral = 20
         RectDuct = 22
         FreonPipe = 31
+        ''' <summary>Other names: sizes as outside diameters in millimetres, or as pipe threads in inches.</summary>
+        Millimeters = Cu_Steel_OD
+        Inches = ISO_228
     End Enum
 
     ''' <summary>
@@ -1751,6 +1756,12 @@ Public Class ModelConnection
         Top = 6
         Axis = 11
         Cylinder = 21
+        ''' <summary>Other names: the side towards negative X is the left one, the upper side the top.</summary>
+        XNegative = Left
+        Upper = Top
+        ''' <summary>The sides by number (their values): side 1 is the front, side 6 the top.</summary>
+        Side1 = Front
+        Side6 = Top
     End Enum
 End Class
 

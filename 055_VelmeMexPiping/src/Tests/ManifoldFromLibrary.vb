@@ -11,6 +11,11 @@ Namespace Tests
     <TestClass>
     Public Class ManifoldFromLibrary
 
+        <ClassInitialize>
+        Public Shared Sub Initialize(tc As TestContext)
+            TestApplication.EnsureCurrent()
+        End Sub
+
         <TestMethod>
         Public Sub ManifoldHasItsPortsAndAccessoriesFromTheLibrary()
             Dim [lib] As New PipeAccessoriesLibrary()

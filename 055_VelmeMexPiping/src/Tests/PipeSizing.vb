@@ -10,6 +10,11 @@ Namespace Tests
     <TestClass>
     Public Class PipeSizing
 
+        <ClassInitialize>
+        Public Shared Sub Initialize(tc As TestContext)
+            TestApplication.EnsureCurrent()
+        End Sub
+
         <TestMethod>
         Public Sub PipesGetTheirDiameterFromThePipingSystemTableForTheirFlow()
             Dim table As New PipeTable("Copper", PipeTable.TubeType.Rigid, PipeTable.TubeMaterial.Copper)

@@ -16,7 +16,7 @@ Public Class pnlElectricalModels
     Implements IReceivesActions
     Implements VelmeMex.WindowsForms.ILocalizable
 
-    Public Property pnlProducts As VelmeMex.Products.UI.IProductsContainer Implements VelmeMex.Products.UI.IModelMainPanel.pnlProducts
+    Public Property pnlProducts As VelmeMex.Products.UI.IProductsContainer
     Private WithEvents _xModels As WindowsForms.XGrid
     Private WithEvents _xControls As WindowsForms.XControlList
 
@@ -104,7 +104,7 @@ Public Class pnlElectricalModels
     ''' <summary>
     ''' List of selected models
     ''' </summary>
-    Public ReadOnly Property SelectedModels As List(Of VelmeMex.Products.Model) Implements VelmeMex.Products.UI.IModelMainPanel.SelectedModels
+    Public ReadOnly Property SelectedModels As List(Of VelmeMex.Products.Model)
         Get
             Dim lm As New List(Of Model)
             For Each r In Me.GridModels.Selected.Rows
@@ -430,10 +430,10 @@ Public Class pnlElectricalModels
 #End Region
 
 #Region "xPropertyGrid Events"
-    Public Sub xPropGrid_ChangedData(sender As WindowsForms.XControl, cmd As Undo.Command, propertyItem As WindowsForms.PropertiesGrid.PropData, boundObject As Object)
+    Public Sub xPropGrid_ChangedData(sender As WindowsForms.XControl, cmd As Undo.Command, propertyItem As WindowsForms.PropertiesGrid.PropData, boundObject As Object) Implements VelmeMex.Products.UI.IModelMainPanel.xPropGrid_ChangedData
 
     End Sub
-    Public Sub xPropGrid_PropertyButtonClicked(sender As WindowsForms.XPropertyGrid, PropData As WindowsForms.PropertiesGrid.PropData)
+    Public Sub xPropGrid_PropertyButtonClicked(sender As WindowsForms.XPropertyGrid, PropData As WindowsForms.PropertiesGrid.PropData) Implements VelmeMex.Products.UI.IModelMainPanel.xPropGrid_PropertyButtonClicked
 
     End Sub
 #End Region

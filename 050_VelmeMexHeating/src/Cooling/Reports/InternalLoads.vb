@@ -173,21 +173,21 @@ Namespace Cooling.Reports
 
                 ' The title spans all ten columns. The two group cells below also span 2+3+3+2 =
                 ' 10.
-                .AddCell(String.Format("Ζώνη : {0}", flat.FullName), _doc.GetStyle("ExtraSmallLabel"), Document.ParentCellColor, nColumnSpan:=10)
-                .AddCell(_strings.LocalizedString("Room"), nColumnSpan:=2)
-                .AddCell(_strings.LocalizedString("Activity"), nColumnSpan:=3)
-                .AddCell(_strings.LocalizedString("NoOfPeople"), nColumnSpan:=3)
-                .AddCell(_strings.LocalizedString("Miscellaneous"), nColumnSpan:=2)
-                .AddCell(_strings.LocalizedString("Room"), nRowSpan:=2)
+                .AddCell(String.Format("Ζώνη : {0}", flat.FullName), _doc.GetStyle("ExtraSmallLabel"), Document.ParentCellColor, colspan:=10)
+                .AddCell(_strings.LocalizedString("Room"), colspan:=2)
+                .AddCell(_strings.LocalizedString("Activity"), colspan:=3)
+                .AddCell(_strings.LocalizedString("NoOfPeople"), colspan:=3)
+                .AddCell(_strings.LocalizedString("Miscellaneous"), colspan:=2)
+                .AddCell(_strings.LocalizedString("Room"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("Area"))
-                .AddCell(_strings.LocalizedString("Activity"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("Activity"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("SensiblePerPerson"))
                 .AddCell(_strings.LocalizedString("LatentPerPerson"))
-                .AddCell(_strings.LocalizedString("Quantity"), nRowSpan:=2)
-                .AddCell(_strings.LocalizedString("Unit"), nRowSpan:=2)
-                .AddCell(_strings.LocalizedString("NoOfPeople"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("Quantity"), rowSpan:=2)
+                .AddCell(_strings.LocalizedString("Unit"), rowSpan:=2)
+                .AddCell(_strings.LocalizedString("NoOfPeople"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("PercentageThatRadiates"))
-                .AddCell(_strings.LocalizedString("TimeSchedule"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("TimeSchedule"), rowSpan:=2)
                 ' Fills the four columns the row above left open (Area, sensible, latent,
                 ' radiant). Rowspan cells already cover the other six.
                 .AddCells({_unitA, _unitP, _unitP, "[%]"})
@@ -205,8 +205,8 @@ Namespace Cooling.Reports
 
                     ' Room and area span all of the room's entries, so each entry below adds only
                     ' the remaining eight cells.
-                    .AddCell(room.Name, aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Center, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, nRowSpan:=r.People.Count)
-                    .AddCell(String.Format("{0:N2}", room.Area), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, nRowSpan:=r.People.Count)
+                    .AddCell(room.Name, aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Center, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, rowSpan:=r.People.Count)
+                    .AddCell(String.Format("{0:N2}", room.Area), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, rowSpan:=r.People.Count)
 
                     For Each p As RoomPeople In r.People
                         .AddCells({
@@ -227,7 +227,7 @@ Namespace Cooling.Reports
 
                 ' Seven spanned cells plus three gives ten. The count sits under the people
                 ' column.
-                .AddCell("Σύνoλο ατόμων ζώνης", nColumnSpan:=7)
+                .AddCell("Σύνoλο ατόμων ζώνης", colspan:=7)
                 .AddCells({String.Format("{0:N0}", TotalPeopleInZone), "", ""})
             End With
 
@@ -249,18 +249,18 @@ Namespace Cooling.Reports
                 .Cell_ActiveHorizontalAlignment = Documents.Style.HorizontalAlignments.Right
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
-                .AddCell(String.Format("Ζώνη : {0}", flat.FullName), _doc.GetStyle("ExtraSmallLabel"), Document.ParentCellColor, nColumnSpan:=8)
-                .AddCell(_strings.LocalizedString("Room"), nColumnSpan:=2)
-                .AddCell(_strings.LocalizedString("Watt"), nColumnSpan:=3)
-                .AddCell(_strings.LocalizedString("Miscellaneous"), nColumnSpan:=3)
-                .AddCell(_strings.LocalizedString("Room"), nRowSpan:=2)
+                .AddCell(String.Format("Ζώνη : {0}", flat.FullName), _doc.GetStyle("ExtraSmallLabel"), Document.ParentCellColor, colspan:=8)
+                .AddCell(_strings.LocalizedString("Room"), colspan:=2)
+                .AddCell(_strings.LocalizedString("Watt"), colspan:=3)
+                .AddCell(_strings.LocalizedString("Miscellaneous"), colspan:=3)
+                .AddCell(_strings.LocalizedString("Room"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("Area"))
-                .AddCell(_strings.LocalizedString("Quantity"), nRowSpan:=2)
-                .AddCell(_strings.LocalizedString("Unit"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("Quantity"), rowSpan:=2)
+                .AddCell(_strings.LocalizedString("Unit"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("Power"))
-                .AddCell(_strings.LocalizedString("TimeSchedule"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("TimeSchedule"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("PercentageThatRadiates"))
-                .AddCell(_strings.LocalizedString("BallastFactor"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("BallastFactor"), rowSpan:=2)
                 ' Fills the Area, Power and radiant columns. These unit labels are fixed text, not
                 ' taken from the project units.
                 .AddCells({"[m2]", "[W]", "[%]"})
@@ -271,8 +271,8 @@ Namespace Cooling.Reports
                     If r.Lights.Count < 1 Then
                         Continue For
                     End If
-                    .AddCell(room.Name, aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, nRowSpan:=r.Lights.Count)
-                    .AddCell(String.Format("{0:N2}", room.Area), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, nRowSpan:=r.Lights.Count)
+                    .AddCell(room.Name, aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, rowSpan:=r.Lights.Count)
+                    .AddCell(String.Format("{0:N2}", room.Area), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, rowSpan:=r.Lights.Count)
                     For Each lg In r.Lights
 
 
@@ -293,7 +293,7 @@ Namespace Cooling.Reports
 
                 ' Four spanned cells (room, area, quantity, unit) plus four gives eight, so the
                 ' total sits under Power.
-                .AddCell("Σύνoλο φωτιστικών ζώνης", nColumnSpan:=4)
+                .AddCell("Σύνoλο φωτιστικών ζώνης", colspan:=4)
                 .AddCells({String.Format("{0:N0}", TotalWattInZone), "", "", ""})
             End With
 
@@ -317,22 +317,22 @@ Namespace Cooling.Reports
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
                 ' Eleven equals the group spans below: 2+4+3+2.
-                .AddCell(String.Format("Ζώνη : {0}", flat.FullName), _doc.GetStyle("ExtraSmallLabel"), Document.ParentCellColor, nColumnSpan:=11)
-                .AddCell(_strings.LocalizedString("Room"), nColumnSpan:=2)
-                .AddCell(_strings.LocalizedString("SensibleDeviceLoad"), nColumnSpan:=4)
-                .AddCell(_strings.LocalizedString("LatentDeviceLoad"), nColumnSpan:=3)
-                .AddCell(_strings.LocalizedString("Miscellaneous"), nColumnSpan:=2)
+                .AddCell(String.Format("Ζώνη : {0}", flat.FullName), _doc.GetStyle("ExtraSmallLabel"), Document.ParentCellColor, colspan:=11)
+                .AddCell(_strings.LocalizedString("Room"), colspan:=2)
+                .AddCell(_strings.LocalizedString("SensibleDeviceLoad"), colspan:=4)
+                .AddCell(_strings.LocalizedString("LatentDeviceLoad"), colspan:=3)
+                .AddCell(_strings.LocalizedString("Miscellaneous"), colspan:=2)
 
-                .AddCell(_strings.LocalizedString("Room"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("Room"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("Area"))
-                .AddCell(_strings.LocalizedString("DeviceName"), nRowSpan:=2)
-                .AddCell(_strings.LocalizedString("Quantity"), nRowSpan:=2)
-                .AddCell(_strings.LocalizedString("Unit"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("DeviceName"), rowSpan:=2)
+                .AddCell(_strings.LocalizedString("Quantity"), rowSpan:=2)
+                .AddCell(_strings.LocalizedString("Unit"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("SensibleLoad"))
-                .AddCell(_strings.LocalizedString("Quantity"), nRowSpan:=2)
-                .AddCell(_strings.LocalizedString("Unit"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("Quantity"), rowSpan:=2)
+                .AddCell(_strings.LocalizedString("Unit"), rowSpan:=2)
                 .AddCell(_strings.LocalizedString("LatentLoad"))
-                .AddCell(_strings.LocalizedString("TimeSchedule"), nRowSpan:=2)
+                .AddCell(_strings.LocalizedString("TimeSchedule"), rowSpan:=2)
 
                 .AddCell(_strings.LocalizedString("PercentageThatRadiates"))
 
@@ -347,8 +347,8 @@ Namespace Cooling.Reports
                         Continue For
                     End If
 
-                    .AddCell(room.Name, _doc.GetStyle("ExtraSmallLabel"), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, nRowSpan:=r.Miscellaneous.Count)
-                    .AddCell(String.Format("{0:N2}", room.Area), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, nRowSpan:=r.Miscellaneous.Count)
+                    .AddCell(room.Name, _doc.GetStyle("ExtraSmallLabel"), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, rowSpan:=r.Miscellaneous.Count)
+                    .AddCell(String.Format("{0:N2}", room.Area), aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Right, aVerticalAlignment:=Documents.Style.VerticalAlignments.Middle, rowSpan:=r.Miscellaneous.Count)
                     For Each m As RoomMiscellaneous In r.Miscellaneous
 
                         .AddCells({
@@ -372,7 +372,7 @@ Namespace Cooling.Reports
                 Next ' room
                 ' Five spanned cells plus six gives eleven. The sums fall under the sensible and
                 ' latent load columns.
-                .AddCell("Σύνoλο συσκευών ζώνης", nColumnSpan:=5)
+                .AddCell("Σύνoλο συσκευών ζώνης", colspan:=5)
                 .AddCells({String.Format("{0:N0}", TotalWattSensibleInZone), "", "", String.Format("{0:N0}", TotalWattLatentInZone), "", ""})
             End With
 

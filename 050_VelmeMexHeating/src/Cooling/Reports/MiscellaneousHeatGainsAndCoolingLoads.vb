@@ -154,7 +154,7 @@ Namespace Cooling.Reports
                 .AddCell(_project.CoolingSettings.RTFAirCirculationName, _doc.GetStyle("Small"))
                 ' Spans the air-circulation and floor-mass rows because w1 depends on both. The
                 ' third column therefore has three cells across four rows.
-                .AddCell($"w<sub>1</sub> = {w1:N3}", _doc.GetStyle("Small"), aHorizontalAlignment:=Style.HorizontalAlignments.Center, nRowSpan:=2)
+                .AddCell($"w<sub>1</sub> = {w1:N3}", _doc.GetStyle("Small"), aHorizontalAlignment:=Style.HorizontalAlignments.Center, rowSpan:=2)
 
                 .AddCell("Ειδική μάζα δαπέδου", _doc.GetStyle("HeaderSmall"), Document.ReportTableHeaderColor)
                 .AddCell(_project.CoolingSettings.RTFFloorMassName, _doc.GetStyle("Small"))

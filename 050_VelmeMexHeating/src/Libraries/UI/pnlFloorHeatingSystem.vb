@@ -28,46 +28,46 @@ Partial Public Class pnlFloorHeatingSystem
 
 #Region "Components"
 	Dim components As IContainer
-	Friend WithEvents lblMeanFloorTemperature As Label
-	Friend WithEvents labelQ As Label
-	Friend WithEvents lblFloorSurfaceHeatFlowDensity1 As Label
-	Friend WithEvents labelTHITA_m As Label
-	Friend WithEvents lblMean As Label
+	Friend WithEvents lblMeanFloorTemperature As System.Windows.Forms.Label
+	Friend WithEvents labelQ As System.Windows.Forms.Label
+	Friend WithEvents lblFloorSurfaceHeatFlowDensity1 As System.Windows.Forms.Label
+	Friend WithEvents labelTHITA_m As System.Windows.Forms.Label
+	Friend WithEvents lblMean As System.Windows.Forms.Label
 	Friend WithEvents groupDesignTemperatures1 As GroupBox
 	Friend WithEvents textTHITA_R As NumericUpDown
-	Friend WithEvents labelUnitTemperature5 As Label
-	Friend WithEvents labelUnitTemperature4 As Label
-	Friend WithEvents labelSymbolThitaR As Label
-	Friend WithEvents labelSymbolThitaV As Label
-	Friend WithEvents lblReturn1 As Label
+	Friend WithEvents labelUnitTemperature5 As System.Windows.Forms.Label
+	Friend WithEvents labelUnitTemperature4 As System.Windows.Forms.Label
+	Friend WithEvents labelSymbolThitaR As System.Windows.Forms.Label
+	Friend WithEvents labelSymbolThitaV As System.Windows.Forms.Label
+	Friend WithEvents lblReturn1 As System.Windows.Forms.Label
 	Friend WithEvents textTHITA_V As NumericUpDown
-	Friend WithEvents lblSupply1 As Label
-	Friend WithEvents labelUnitTemperature As Label
-	Friend WithEvents labelSymbolThitaI As Label
+	Friend WithEvents lblSupply1 As System.Windows.Forms.Label
+	Friend WithEvents labelUnitTemperature As System.Windows.Forms.Label
+	Friend WithEvents labelSymbolThitaI As System.Windows.Forms.Label
 	Friend WithEvents textTHITA_I As NumericUpDown
-	Friend WithEvents lblRoomTemperature1 As Label
+	Friend WithEvents lblRoomTemperature1 As System.Windows.Forms.Label
 	Friend WithEvents grpCoolingSurface As GroupBox
-	Friend WithEvents Label1 As Label
-	Friend WithEvents lblFloorSurfaceHeatFlowDensity2 As Label
+	Friend WithEvents Label1 As System.Windows.Forms.Label
+	Friend WithEvents lblFloorSurfaceHeatFlowDensity2 As System.Windows.Forms.Label
 	Friend WithEvents checkCoolingSystem As CheckBox
-	Friend WithEvents labelUnitLength4 As Label
-	Friend WithEvents lblPipeDensity As Label
-	Friend WithEvents labelSymbolVA As Label
+	Friend WithEvents labelUnitLength4 As System.Windows.Forms.Label
+	Friend WithEvents lblPipeDensity As System.Windows.Forms.Label
+	Friend WithEvents labelSymbolVA As System.Windows.Forms.Label
 	Friend WithEvents textTcm As NumericUpDown
-	Friend WithEvents Label3 As Label
-	Friend WithEvents lblDifferencialTemperature2 As Label
-	Friend WithEvents labelD_THITA_H As Label
-	Friend WithEvents lblDifferencialTemperature1 As Label
-	Friend WithEvents labelCoefficients As Label
+	Friend WithEvents Label3 As System.Windows.Forms.Label
+	Friend WithEvents lblDifferencialTemperature2 As System.Windows.Forms.Label
+	Friend WithEvents labelD_THITA_H As System.Windows.Forms.Label
+	Friend WithEvents lblDifferencialTemperature1 As System.Windows.Forms.Label
+	Friend WithEvents labelCoefficients As System.Windows.Forms.Label
 	Friend WithEvents groupRoomData As GroupBox
-	Friend WithEvents labelSymbolqA As Label
+	Friend WithEvents labelSymbolqA As System.Windows.Forms.Label
 	Friend WithEvents NumericUpDown4 As NumericUpDown
-	Friend WithEvents lblRequiredThermalFlow As Label
-	Friend WithEvents labelQH As Label
-	Friend WithEvents lblFloorCoefficient As Label
-	Friend WithEvents labelUnitPipeThermalPerformance As Label
+	Friend WithEvents lblRequiredThermalFlow As System.Windows.Forms.Label
+	Friend WithEvents labelQH As System.Windows.Forms.Label
+	Friend WithEvents lblFloorCoefficient As System.Windows.Forms.Label
+	Friend WithEvents labelUnitPipeThermalPerformance As System.Windows.Forms.Label
 	Friend WithEvents numericThermalPerformance As NumericUpDown
-	Friend WithEvents labelPipeThermalPerformance As Label
+	Friend WithEvents labelPipeThermalPerformance As System.Windows.Forms.Label
 	Friend WithEvents checkBoxPipeThermalPerformance As CheckBox
 #End Region
 

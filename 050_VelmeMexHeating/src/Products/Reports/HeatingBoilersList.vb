@@ -97,17 +97,17 @@ Public Class HeatingBoilersList
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
             .Cell_ActiveBackColor = Nothing
 
-            .AddCell(_Strings.LocalizedString("Manufacturer"), cBackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("Manufacturer"), BackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.ManufacturerName)
-            .AddCell(_Strings.LocalizedString("Family"), cBackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("Family"), BackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.Name)
 
-            .AddCell("", cBackColor:=Document.ReportTableHeaderColor)
+            .AddCell("", BackColor:=Document.ReportTableHeaderColor)
             .AddCell("")
-            .AddCell("", cBackColor:=Document.ReportTableHeaderColor)
+            .AddCell("", BackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.Standards)
 
-            .AddCell(_Strings.LocalizedString("Notes"), cBackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("Notes"), BackColor:=Document.ReportTableHeaderColor)
             .AddCell(Family.Notes)
         End With
         Return oTable
@@ -122,7 +122,7 @@ Public Class HeatingBoilersList
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
             .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
-            .AddCell(_Strings.LocalizedString("IndicativePhoto"), cBackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("IndicativePhoto"), BackColor:=Document.ReportTableHeaderColor)
             ' The image is drawn at half the printable width.
             .AddCell(New Table.Cell(New Image(Family.ImageBitmap, PageNetWidth * 0.5),
                                     HorizontalAlignment:=Style.HorizontalAlignments.Center))
@@ -138,7 +138,7 @@ Public Class HeatingBoilersList
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
             .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
-            .AddCell(_Strings.LocalizedString("DimensionDrawing"), cBackColor:=Document.ReportTableHeaderColor)
+            .AddCell(_Strings.LocalizedString("DimensionDrawing"), BackColor:=Document.ReportTableHeaderColor)
             .AddCell(New Table.Cell(New Image(Family.DimensionDrawingBitmap, PageNetWidth * 0.5),
                                     HorizontalAlignment:=Style.HorizontalAlignments.Center))
         End With

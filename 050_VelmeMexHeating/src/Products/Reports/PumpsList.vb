@@ -117,10 +117,10 @@ Namespace Products.Reports
         ''' </list>
         ''' </remarks>
         '-------------------------------------------------------------------------------
-        Private Function GetHeaderTable(ByVal family As Piping.Products.PumpTable) As Table
+        Private Function GetHeaderTable(ByVal family As Piping.Products.PumpTable) As VelmeMex.Documents.Table
             ' Two columns at 25/75. Cells are added in label and value pairs, so each pair fills
             ' one row.
-            Dim t As New Table(MyBase.PageNetWidth, 25.0F, 75.0F)
+            Dim t As New VelmeMex.Documents.Table(MyBase.PageNetWidth, 25.0F, 75.0F)
             'Style
             With t
                 .Cell_ActiveStyle = _Doc.GetStyle("SmallLabel")
@@ -156,9 +156,9 @@ Namespace Products.Reports
         ''' </list>
         ''' </remarks>
         '-------------------------------------------------------------------------------
-        Private Function GetIndicativePhotoTable(ByVal family As Piping.Products.PumpTable) As Table
+        Private Function GetIndicativePhotoTable(ByVal family As Piping.Products.PumpTable) As VelmeMex.Documents.Table
             ' KeepTogether keeps the caption row on the same page as its image.
-            Dim t As New Table(MyBase.PageNetWidth, 100.0F)
+            Dim t As New VelmeMex.Documents.Table(MyBase.PageNetWidth, 100.0F)
             With t
                 .KeepTogether = True
                 .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
@@ -167,7 +167,7 @@ Namespace Products.Reports
                 '
                 .AddCell(_Strings.LocalizedString("IndicativePhoto"), Nothing, Documents.Document.ReportTableHeaderColor)
                 ' The photo is scaled to half the net page width and centred in the single cell.
-                .AddCell(New Table.Cell(New VelmeMex.Documents.Image(family.ImageBitmap, MyBase.PageNetWidth * 0.5, True, Style.HorizontalAlignments.Left), Color.Empty, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle))
+                .AddCell(New VelmeMex.Documents.Table.Cell(New VelmeMex.Documents.Image(family.ImageBitmap, MyBase.PageNetWidth * 0.5, True, Style.HorizontalAlignments.Left), Color.Empty, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle))
             End With
             Return t
         End Function
@@ -179,8 +179,8 @@ Namespace Products.Reports
         ''' </list>
         ''' </remarks>
         '-------------------------------------------------------------------------------
-        Private Function GetDimensionDrawingTable(ByVal family As Piping.Products.PumpTable) As Table
-            Dim t As New Table(MyBase.PageNetWidth, 100.0F)
+        Private Function GetDimensionDrawingTable(ByVal family As Piping.Products.PumpTable) As VelmeMex.Documents.Table
+            Dim t As New VelmeMex.Documents.Table(MyBase.PageNetWidth, 100.0F)
             With t
                 .KeepTogether = True
                 .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
@@ -190,18 +190,18 @@ Namespace Products.Reports
                 .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Document.ReportTableHeaderColor)
                 ' The drawing uses the same half-width scaling as the photo so both images match
                 ' in size.
-                .AddCell(New Table.Cell(New Documents.Image(family.DimensionDrawingBitmap, MyBase.PageNetWidth * 0.5, True, Style.HorizontalAlignments.Left), Color.Empty, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle))
+                .AddCell(New VelmeMex.Documents.Table.Cell(New Documents.Image(family.DimensionDrawingBitmap, MyBase.PageNetWidth * 0.5, True, Style.HorizontalAlignments.Left), Color.Empty, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle))
             End With
             Return t
         End Function
         '===============================================================================
         ''' <summary> Get Models information </summary>
         '-------------------------------------------------------------------------------
-        Private Function GetModelsTable(ByVal family As Piping.Products.PumpTable) As Table
+        Private Function GetModelsTable(ByVal family As Piping.Products.PumpTable) As VelmeMex.Documents.Table
             ' The first argument is the "No" column width; with the rest there are eleven widths
             ' summing to 100 (4+25+13+8+5×6+6+14). Their count must match the eleven cells of each
             ' model row.
-            Dim t As New Table(MyBase.PageNetWidth, 4, 25.0F, 13.0F, 8.0F, 6.0F, 6.0F, 6.0F, 6.0F, 6.0F, 6.0F, 14.0F)
+            Dim t As New VelmeMex.Documents.Table(MyBase.PageNetWidth, 4, 25.0F, 13.0F, 8.0F, 6.0F, 6.0F, 6.0F, 6.0F, 6.0F, 6.0F, 14.0F)
             With t
                 .KeepTogether = True
                 .Cell_ActiveStyle = _Doc.GetStyle("Small")

@@ -236,9 +236,9 @@ Namespace Products.Reports
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
 
-                .AddCell(_Strings.LocalizedString("Models"), nColumnSpan:=4)
-                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} A", nColumnSpan:=2)
-                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} B", nColumnSpan:=2)
+                .AddCell(_Strings.LocalizedString("Models"), colspan:=4)
+                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} A", colspan:=2)
+                .AddCell($"{_Strings.LocalizedString("ConnectionPort")} B", colspan:=2)
 
 
                 .Cell_ActiveStyle = _Doc.GetStyle("ExtraSmallValue")
@@ -272,8 +272,8 @@ Namespace Products.Reports
                 .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
-                .AddCell(_Strings.LocalizedString("Models"), nColumnSpan:=3)
-                .AddCell($"{_Strings.LocalizedString("Dimensions")}  (mm)", nColumnSpan:=14)
+                .AddCell(_Strings.LocalizedString("Models"), colspan:=3)
+                .AddCell($"{_Strings.LocalizedString("Dimensions")}  (mm)", colspan:=14)
                 .Cell_ActiveStyle = _Doc.GetStyle("ExtraSmallValue")
                 .AddCells({_Strings.LocalizedString("No"), _Strings.LocalizedString("Model"), _Strings.LocalizedString("Ports"), "L0", "L1", "L2", "L3", "L4", "L5", "L6", "L7", "L8", "L9", "L10", "L11", "L12", "L13"})
                 .Cell_ActiveBackColor = Nothing
