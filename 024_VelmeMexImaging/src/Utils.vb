@@ -200,6 +200,9 @@ Public Class Utils
             Case OverlayPosition.MiddleLeft
                 x = 0
                 y = (h - ih) / 2
+            Case OverlayPosition.MiddleRight
+                x = w - iw
+                y = (h - ih) / 2
             ' UpperLeft and any value outside the enum land here.
             Case Else ' Top left
                 x = 0
@@ -869,6 +872,7 @@ Public Class Utils
         LowerLeft = 3
         LowerRight = 4
         MiddleLeft = 5
+        MiddleRight = 6
     End Enum
 
 End Class

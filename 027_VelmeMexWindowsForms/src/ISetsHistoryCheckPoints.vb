@@ -8,6 +8,6 @@ Public Interface ISetsHistoryCheckPoints
     Event SetHistoryCheckPoint()
 
     ReadOnly Property PanelTree_SelectedNodeName As String
-    ReadOnly Property PanelTree As TreeView
+    ReadOnly Property PanelTree As System.Windows.Forms.TreeView
 
 End Interface

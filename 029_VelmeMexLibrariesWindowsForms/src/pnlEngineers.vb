@@ -150,7 +150,7 @@ Public Class pnlEngineers
 
 		Return _Toolset
 	End Function
-	Public ReadOnly Property PanelTree As TreeView Implements ISetsHistoryCheckPoints.PanelTree
+	Public ReadOnly Property PanelTree As System.Windows.Forms.TreeView Implements ISetsHistoryCheckPoints.PanelTree
 		Get
 			Return Nothing
 		End Get

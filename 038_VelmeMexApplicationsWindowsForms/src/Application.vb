@@ -185,7 +185,7 @@ Public Class Application
         End Get
     End Property
 
-    Public Overrides Function OpenProject(ByVal filename As String, ByRef retOpenResult As Projects.Project.OpenProjectResult) As Projects.Project
+    Public Overrides Function OpenProject(ByVal filename As String, ByRef retOpenResult As VelmeMex.Projects.Project.OpenProjectResult) As VelmeMex.Projects.Project
         ' This holds the whole lowercased file name, not just its extension. EndsWith then makes
         ' the test ignore the case of the file name.
         Dim ext As String = filename.ToLowerInvariant
@@ -204,7 +204,7 @@ Public Class Application
                 ' The project keeps the report's path as its file name.
                 prj.FileName = filename
                 ' retOpenResult is set here only on success.
-                retOpenResult = Projects.Project.OpenProjectResult.Loaded
+                retOpenResult = VelmeMex.Projects.Project.OpenProjectResult.Loaded
                 Return prj
             Else
                 ' If the report cannot be read, Nothing is returned and retOpenResult keeps the
@@ -224,7 +224,7 @@ Public Class Application
         Return New frmProjectMain()
     End Function
 
-    Public Overrides Function GetNewProject(Optional chooseTemplate As Boolean = False) As Projects.Project
+    Public Overrides Function GetNewProject(Optional chooseTemplate As Boolean = False) As VelmeMex.Projects.Project
         Dim retProject As HeatingProject = Nothing
 
         Dim templatesForm As VelmeMex.Applications.MainForms.frmProjectTemplates
@@ -235,7 +235,7 @@ Public Class Application
             ' When the dialog is cancelled, retProject stays Nothing and the caller receives
             ' Nothing.
             If retform = DialogResult.OK Then
-                Dim JTemplate As Projects.ProjectTemplate = templatesForm.SelectedTemplate
+                Dim JTemplate As VelmeMex.Projects.ProjectTemplate = templatesForm.SelectedTemplate
                 retProject = New HeatingProject(MyBase.GetNewProjectName(), JTemplate.File)
             End If
         Else
@@ -256,14 +256,14 @@ Public Class Application
         ' The last two folders sit under the VelmeMex app-data root rather than this application's
         ' own folder.
         Return New List(Of SettingsFileLoadAction) From {
-               New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("recentprojects"), AddressOf Projects.RecentList.Load),
+               New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("recentprojects"), AddressOf VelmeMex.Projects.RecentList.Load),
                New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("settings"), AddressOf AppSettings.LoadFromDisk),
                New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("controlssettings"), Sub() WindowsForms.ControlsSettings.LoadSettings(MainForm.FocusedPanel)),
                New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("elementsListSettings"), AddressOf Architectural.UI.frmElementsList.Settings.Load),
                New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("lastcheckforupdates"), Sub() Utilities.UpdatesChecker.NeedToCheckForUpdates(MyBase.Name)),
                New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("reportsettings"), AddressOf Reports.Settings.Load),
                New SettingsFileLoadAction(MyBase.Folders.GetAppDataFolder("unit_settings"), AddressOf UnitSettings.Load),
-               New SettingsFileLoadAction(Applications.Folders.GetAppDataRootVelmeMexFolder("building_model_settings"), AddressOf Architectural.UI.ModelSettings.LoadFromDisk),
+               New SettingsFileLoadAction(Applications.Folders.GetAppDataRootVelmeMexFolder("building_model_settings"), AddressOf Architectural.ModelSettings.LoadFromDisk),
                New SettingsFileLoadAction(Applications.Folders.GetAppDataRootVelmeMexFolder("libraries\settings"), AddressOf Libraries.Settings.LoadFromDisk)
         }
 
@@ -289,7 +289,7 @@ Public Class Application
         Return appSpecificTypeNameReplacements
     End Function
 
-    Public Overrides Function ImportFrom(filename As String) As Projects.Project
+    Public Overrides Function ImportFrom(filename As String) As VelmeMex.Projects.Project
         ' Building models are imported from IFC files into a new project.
         Dim importer = New Heating.IFCImporter()
         Return importer.ImportFrom(filename)

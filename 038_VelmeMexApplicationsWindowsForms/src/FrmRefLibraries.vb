@@ -70,7 +70,7 @@ Public Class frmRefLibraries
 
 			Case GetType(pnlEngineers).Name
 				' Store mode, with no project attached.
-				Return New pnlEngineers(pnlEngineers.PanelMode.Store, Nothing, "TabGeneral", False)
+				Return New pnlEngineers(pnlEngineers.PanelMode.Library, Nothing, "TabGeneral", False)
 
 			Case GetType(Architectural.UI.ConstructionTypes.pnlLibConstructionMaterials).Name
 				Return New Architectural.UI.ConstructionTypes.pnlLibConstructionMaterials
@@ -112,7 +112,7 @@ Public Class frmRefLibraries
 				Return New Piping.Products.UI.pnlLibAccessories(Units)
 
 			Case GetType(pnlEngineers).Name
-				Return New pnlEngineers(pnlEngineers.PanelMode.Store, Nothing, "TabGeneral", False)
+				Return New pnlEngineers(pnlEngineers.PanelMode.Library, Nothing, "TabGeneral", False)
 
 			Case GetType(pnlDescriptions).Name
 				Return New pnlDescriptions(Descriptions.HeatingCategories, True)

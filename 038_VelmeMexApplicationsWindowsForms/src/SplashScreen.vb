@@ -4,8 +4,8 @@ Public Class SplashScreen
 	Public Sub New()
 		InitializeComponent()
 
-		Dim assemblyVersion As Version =  Reflection.Assembly.GetEntryAssembly.GetName.Version
-		Dim fileInfo As New IO.FileInfo(Reflection.Assembly.GetEntryAssembly.Location)
+		Dim assemblyVersion As Version =  Assembly.GetEntryAssembly.GetName.Version
+		Dim fileInfo As New IO.FileInfo(Assembly.GetEntryAssembly.Location)
 		LabelVersionInfo.Text = $"v{assemblyVersion.ToString(3)}   {fileInfo.LastWriteTime.Month}/{fileInfo.LastWriteTime.Year}"
 		LabelTitle.Text = IO.File.ReadAllText(InfoFile)
    BackgroundImage = Image.FromFile(SplashBackgroundFile)
@@ -16,7 +16,7 @@ Public Class SplashScreen
 
 	Private ReadOnly Property Dir As IO.DirectoryInfo
 		Get
-			Return New IO.DirectoryInfo(IO.Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly.Location))
+			Return New IO.DirectoryInfo(IO.Path.GetDirectoryName(Assembly.GetEntryAssembly.Location))
 		End Get
 	End Property
 

@@ -22,7 +22,7 @@ Public Class frmProjectMain
 		Me.Text = "HeatingDesign"
 
 		'Add any initialization after the InitializeComponent() call.
-		Dim w = New Applications.WindowsForms.Application()
+		Dim w = New HeatingDesign.Application()
 		' The application object is registered and initialized before the products manager is
 		' built from its language, and before the base form initializes.
 		Applications.Application.SetInstance(w)
@@ -123,7 +123,7 @@ Public Class frmProjectMain
 	Protected Overrides Function GetSaveAsFileTypes() As IEnumerable(Of FileType)
 		Dim lst As List(Of FileType) = FileType.GetAllIfc().ToList()
 		' The native format goes at index 0, ahead of the IFC types.
-		lst.Insert(0, New FileType(L("HeatingDesign file", "Αρχείο HeatingDesign"), "heatingproj", FileType.FileTypeEnum.FileA_Type))
+		lst.Insert(0, New FileType(L("HeatingDesign file", "Αρχείο HeatingDesign"), "heatingproj", FileType.FileTypeEnum.HeatingDesignProject))
 		Return lst
 	End Function
 

@@ -34,7 +34,7 @@ Public Class pnlStartPage
                 ' saved values.
                 Dim reportSettings = Reports.Settings.Load()
 
-                Page = New Reports.Win.pnlEditSettings(reportSettings, Reports.Win.pnlEditSettings.Modes.Settings, False)
+                Page = New Reports.Win.pnlEditSettings(reportSettings, Reports.Win.pnlEditSettings.Modes.ApplicationSettings, False)
 
                 Page.BackColor = Color.White
         End Select

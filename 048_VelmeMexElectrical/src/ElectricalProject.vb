@@ -1035,7 +1035,7 @@ Public Class ElectricalProject
         Dim result As New Dictionary(Of Categories, IEnumerable(Of ModelTable))
         result.Add(Categories.Transformers, Transformers)
         result.Add(Categories.DieselGeneratorSets, DieselGeneratorSets)
-        result.Add(Categories.UninterruptedPowerSupplies, UninteruptedPowerSupplies)
+        result.Add(Categories.UninteruptedPowerSupplies, UninteruptedPowerSupplies)
         result.Add(Categories.ElectricMotors, ElectricMotors)
         result.Add(Categories.PVModules, PVModules)
         result.Add(Categories.PVInverters, PVInverters)
@@ -1506,7 +1506,7 @@ Public Class ElectricalProject
                                        upgradedProject.Transformers.Add(DirectCast(copy, TransformerTable))
                                    Case Categories.DieselGeneratorSets
                                        upgradedProject.DieselGeneratorSets.Add(DirectCast(copy, DieselGeneratorTable))
-                                   Case Categories.UninterruptedPowerSupplies
+                                   Case Categories.UninteruptedPowerSupplies
                                        upgradedProject.UninteruptedPowerSupplies.Add(DirectCast(copy, UPSTable))
                                    Case Categories.ElectricMotors
                                        upgradedProject.ElectricMotors.Add(DirectCast(copy, ElectricMotorTable))
@@ -1567,9 +1567,9 @@ Public Class ElectricalProject
         libModel = productsLibrary.Tables(0).Models(0)
         addTable(libModel.Table, Categories.ElectricMotors)
 
-        productsLibrary = productsManager.GetCachedLibrary(Categories.UninterruptedPowerSupplies, VelmeMex.Libraries.LibraryType.Application)
+        productsLibrary = productsManager.GetCachedLibrary(Categories.UninteruptedPowerSupplies, VelmeMex.Libraries.LibraryType.Application)
         libModel = productsLibrary.GetModel("40eb587a-765f-4b72-b089-4ea326b60259")
-        addTable(libModel.Table, Categories.UninterruptedPowerSupplies)
+        addTable(libModel.Table, Categories.UninteruptedPowerSupplies)
 
         productsLibrary = productsManager.GetCachedLibrary(Categories.Luminaires, VelmeMex.Libraries.LibraryType.Application)
         libModel = productsLibrary.Tables(0).Models(0)
@@ -1612,7 +1612,7 @@ Public Class ElectricalProject
         Next
 
         For Each upsItem In upgradedProject.UninterruptedPowerSources
-            upsItem.Model = DirectCast(getModel("40eb587a-765f-4b72-b089-4ea326b60259", "_libUPSGUID", upsItem, Categories.UninterruptedPowerSupplies), UPSModel)
+            upsItem.Model = DirectCast(getModel("40eb587a-765f-4b72-b089-4ea326b60259", "_libUPSGUID", upsItem, Categories.UninteruptedPowerSupplies), UPSModel)
         Next
 
         For Each inv In upgradedProject.SolarPowerSources

@@ -14,7 +14,7 @@ Public Class LicensingUtils
         Get
             ' An unvalidated license disables the module, and a trial edition disables it as
             ' well.
-            If Licensing.License.Instance.Status <> Licensing.Status.Validated Then Return False
+            If Licensing.License.Instance.Status <> Licensing.Status.Ok Then Return False
             If Licensing.License.Instance.Edition.ToLowerInvariant() = "trial" Then Return False
             ' This is a case-insensitive substring test on the whole module string. Any entry
             ' that contains the text counts.
@@ -24,7 +24,7 @@ Public Class LicensingUtils
 
     Public Shared ReadOnly Property HasPhotoVoltaicParkDesignerModule As Boolean
         Get
-            If Licensing.License.Instance.Status <> Licensing.Status.Validated Then Return False
+            If Licensing.License.Instance.Status <> Licensing.Status.Ok Then Return False
             ' Unlike most modules, a trial edition is not blocked here. It only needs the
             ' module listed.
             Return (Licensing.License.Instance.Modules.ToLowerInvariant().Contains("photovoltaicparkdesigner"))
@@ -34,7 +34,7 @@ Public Class LicensingUtils
 
     Public Shared ReadOnly Property HasNetMeteringFloorPlanDesignerModule As Boolean
         Get
-            If Licensing.License.Instance.Status <> Licensing.Status.Validated Then Return False
+            If Licensing.License.Instance.Status <> Licensing.Status.Ok Then Return False
             ' A validated trial enables this module even when it is not listed, unless
             ' ForBravotix is true.
             If Licensing.License.Instance.Edition.ToLowerInvariant() = "trial" AndAlso Not ForBravotix Then Return True
@@ -65,7 +65,7 @@ Public Class LicensingUtils
 
     Public Shared ReadOnly Property HasYDKEModule As Boolean
         Get
-            If Licensing.License.Instance.Status <> Licensing.Status.Validated Then Return False
+            If Licensing.License.Instance.Status <> Licensing.Status.Ok Then Return False
             If Licensing.License.Instance.Edition.ToLowerInvariant() = "trial" Then Return False
             Return (Licensing.License.Instance.Modules.ToLowerInvariant().Contains("ydke"))
         End Get
@@ -73,7 +73,7 @@ Public Class LicensingUtils
 
     Public Shared ReadOnly Property HasDrawingEditorModule As Boolean
         Get
-            If Licensing.License.Instance.Status <> Licensing.Status.Validated Then Return False
+            If Licensing.License.Instance.Status <> Licensing.Status.Ok Then Return False
             If Licensing.License.Instance.Edition.ToLowerInvariant() = "trial" Then Return False
             Return (Licensing.License.Instance.Modules.ToLowerInvariant().Contains("drawingeditor"))
         End Get
@@ -87,7 +87,7 @@ Public Class LicensingUtils
 
     Public Shared ReadOnly Property HasInternationalStandardsModule As Boolean
         Get
-            If Licensing.License.Instance.Status <> Licensing.Status.Validated Then Return False
+            If Licensing.License.Instance.Status <> Licensing.Status.Ok Then Return False
             If Licensing.License.Instance.Edition.ToLowerInvariant() = "trial" Then Return False
             Return (Licensing.License.Instance.Modules.ToLowerInvariant().Contains("internationalstandards"))
         End Get

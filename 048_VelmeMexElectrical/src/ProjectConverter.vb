@@ -977,7 +977,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
     ''' </summary>
     Private ReadOnly Property GetTransformerDetail(ByVal TableID As Integer, ByVal ProductID As Integer, ByVal project As ElectricalProject) As TransformerModel
         Get
-            Dim library As ProductsLibrary = Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.ElectricalTransformers, LibraryType.Default, New Units())
+            Dim library As ProductsLibrary = Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.Transformers, LibraryType.Default, New Units())
 
             Dim modelTable As TransformerTable = project.Transformers.GetItem(Function(item As TransformerTable) item.TableID = TableID)
 

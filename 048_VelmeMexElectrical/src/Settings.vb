@@ -579,7 +579,7 @@ Public Class Settings
     End Property
     Public ReadOnly Property DefaultUPSModel As Products.UPSModel
         Get
-            Return GetDefaultModel(VelmeMex.Products.Categories.UPSs.ToString)
+            Return GetDefaultModel(VelmeMex.Products.Categories.UninteruptedPowerSupplies.ToString)
         End Get
     End Property
     Public ReadOnly Property DefaultLuminaireModel As Products.LuminaireModel

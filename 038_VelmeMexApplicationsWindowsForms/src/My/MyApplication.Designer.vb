@@ -18,7 +18,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateSplashScreen()
-            Me.SplashScreen = Global.SplashScreen
+            Me.SplashScreen = Global.VelmeMex.Applications.WindowsForms.HeatingDesign.SplashScreen
         End Sub
     End Class
 End Namespace

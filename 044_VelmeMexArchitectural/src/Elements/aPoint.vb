@@ -225,6 +225,20 @@ Public Class aPoint
         LabelRelativeTextInputPoint = 2632
         Legend = 2640
         LegendPoint = 2641
+        ''' <summary>Points of the electrical elements: cable lines, their routes, symbols and PV arrays.</summary>
+        CableLine = 2701
+        CableLineVertex = 2702
+        StibadaVertex = 2703
+        PhotoVoltaicsConnection = 2704
+        LS_TopRight = 2705
+        aMidPoint = 2706
+        FLOORPLAN_VERTEX = 2707
+        Grip = GripPoint
+        ResizeGrip = LineSegmentGrip
+        Tag = TagText
+        Caption = TagText
+        SuggestedPath = SuggestedRoutePoint
+        SymbolConnectionPoint = SymbolAnchorPoint
     End Enum
     ''' <summary>
     ''' Returns Nothing for an empty list or when no point lies strictly closer than offset. On

@@ -19,6 +19,30 @@ Public Class pnlBuildingEnvelope
     Private _ActivePanel As Control
 
     ''' <summary>
+    ''' The building's construction types panel and its opening types panel, one above the other;
+    ''' the construction types show first. The extra tools are the program's (not used by the two
+    ''' panels, which keep their own tools).
+    ''' </summary>
+    Public Sub New(building As Building, units As Units, extraTools As Tools.IEditingTools)
+        InitializeComponent()
+        Me.building = building
+        _pnlProjectConstructionTypes = New pnlProjectConstructionTypes() With {.Dock = DockStyle.Fill}
+        _pnlOpeningTypes = New pnlProjectOpeningTypes(building) With {.Dock = DockStyle.Fill}
+        For Each child As Object In {_pnlProjectConstructionTypes, _pnlOpeningTypes}
+            AddHandler CType(child, IDataChanger).DataChanged, AddressOf DataChangedHandler
+            AddHandler CType(child, IHasToolSet).DeleteRibbonGroupTools, AddressOf DeleteRibbonGroupHandler
+            AddHandler CType(child, IHasToolSet).FocusRibbonTab, AddressOf FocusRibbonTabHandler
+            AddHandler CType(child, IHasToolSet).GetTool, AddressOf GetToolHandler
+            AddHandler CType(child, IHasToolSet).UpdateVisualisedToolset, AddressOf UpdateVisualisedToolsetHandler
+            AddHandler CType(child, IRaisesGenericEvent).GenericEvent, AddressOf GenericEventHandler
+        Next
+        Controls.Add(_pnlOpeningTypes)
+        Controls.Add(_pnlProjectConstructionTypes)
+        _Controls = New XControlList(Me, "Architectural\" & Name, False)
+        _ActivePanel = _pnlProjectConstructionTypes : _ActivePanel.BringToFront()
+    End Sub
+
+    ''' <summary>
     ''' _ActivePanel must implement IHasHelp, IHasToolSet and IReceivesActions. The casts here and
     ''' below throw if it does not.
     ''' </summary>

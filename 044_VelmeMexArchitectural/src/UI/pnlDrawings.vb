@@ -9,6 +9,32 @@ Namespace UI
 Public Class pnlDrawings
     Inherits UserControl
 
+    Private ReadOnly _Drawings As DrawingsFolder
+    Private ReadOnly _Tree As New TreeView With {.Dock = DockStyle.Fill, .Name = "DrawingsTree", .HideSelection = False}
+
+    ''' <summary>
+    ''' Shows the project's drawings folder as a tree of its subfolders and drawings. The extra
+    ''' tools are the program's; the panel draws nothing itself.
+    ''' </summary>
+    Public Sub New(drawings As DrawingsFolder, extraTools As Tools.IEditingTools)
+        _Drawings = drawings
+        Name = "pnlDrawings"
+        Controls.Add(_Tree)
+        If drawings IsNot Nothing Then _Tree.Nodes.Add(FolderNode(drawings))
+        _Tree.ExpandAll()
+    End Sub
+
+    Private Shared Function FolderNode(folder As DrawingsFolder) As TreeNode
+        Dim node As New TreeNode(folder.Name) With {.Tag = folder}
+        For Each f In folder.Folders
+            node.Nodes.Add(FolderNode(f))
+        Next
+        For Each d In folder.Drawings
+            node.Nodes.Add(New TreeNode(d.Name) With {.Tag = d})
+        Next
+        Return node
+    End Function
+
     ''' <summary>
     ''' Adds each document as a new drawing of the folder, named by its key. A name the folder
     ''' already holds gets a number, "Floor 1 (2)", so no drawing is replaced. The documents are

@@ -165,19 +165,19 @@ Namespace Elements
         ''' </summary>
         Public ReadOnly Property LengthU As Double
             Get
-                Return ConvertDimensionsToLength(Me.Length, Building.LengthUnit)
+                Return Units.ConvertDimensionsToLength(Me.Length, Building.LengthUnit)
             End Get
         End Property
 
         Public ReadOnly Property DepthU As Double
             Get
-                Return ConvertDimensionsToLength(Me.Depth, Building.LengthUnit)
+                Return Units.ConvertDimensionsToLength(Me.Depth, Building.LengthUnit)
             End Get
         End Property
 
         Public ReadOnly Property HeightU As Double
             Get
-                Return ConvertDimensionsToLength(Me.Height, Building.LengthUnit)
+                Return Units.ConvertDimensionsToLength(Me.Height, Building.LengthUnit)
             End Get
         End Property
 
@@ -250,7 +250,7 @@ Namespace Elements
         Private Function GetElementBoundingBox() As VelmeMex.Geometry.Box
             ' The footprint is length by depth, centred on Point and rotated by Angle; height does
             ' not affect the plan box.
-            Dim p As New Rectangle(LengthU, DepthU, Point, Angle)
+            Dim p As New Geometry.Rectangle(LengthU, DepthU, Point, Angle)
             Return New VelmeMex.Geometry.Box({p.ToPolyline()})
         End Function
 

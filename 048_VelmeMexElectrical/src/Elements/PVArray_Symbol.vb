@@ -646,18 +646,18 @@ Namespace Elements
         Private Function GetElementBoundingBox() As VelmeMex.Geometry.Box
             Dim rad_angle = Geometry.Angle.DToR(Angle)
             Dim x_rad_angle = Geometry.Angle.DToR(XAxisAngle)
-            Dim r As Rectangle
+            Dim r As Geometry.Rectangle
             If ModulePosition = PVModulePosition.Portrait Then
                 ' The start point is pulled back half a row length against the array angle, so the
                 ' row is centred on the origin along its axis.
                 Dim p = Point.Polar(3.141592653589793 + rad_angle, LengthU * NoOfModulesPerRow / 2)
                 ' Depth is the plan projection of the tilted rows. For example, 2 rows × 1.7 × cos
                 ' 30° ≈ 2.94.
-                r = New Rectangle(p, LengthU * NoOfModulesPerRow + (NoOfModulesPerRow - 1) * Clearance,
+                r = New Geometry.Rectangle(p, LengthU * NoOfModulesPerRow + (NoOfModulesPerRow - 1) * Clearance,
                                   HeightU * NoOfRows * System.Math.Cos(x_rad_angle), Angle)
             Else
                 Dim p = Point.Polar(3.141592653589793 + rad_angle, HeightU * NoOfModulesPerRow / 2)
-                r = New Rectangle(p, HeightU * NoOfModulesPerRow + (NoOfModulesPerRow - 1) * Clearance,
+                r = New Geometry.Rectangle(p, HeightU * NoOfModulesPerRow + (NoOfModulesPerRow - 1) * Clearance,
                                   LengthU * NoOfRows * System.Math.Cos(x_rad_angle), Angle)
             End If
             Return New VelmeMex.Geometry.Box(r.ToPolyline)

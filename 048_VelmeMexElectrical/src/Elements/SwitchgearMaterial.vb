@@ -528,17 +528,17 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
             If Me.MaterialDetailManually Then
                 Dim filename As String = "Common\exclamation_128.png"
                 Dim warningImg As System.Drawing.Image = Imaging.Utils.Resize(Imaging.Utils.GetImage(filename), CInt(_image.Width / 6), CInt(_image.Height / 6), False)
-                _image = Imaging.Utils.MergeImage(_image, warningImg, Imaging.Utils.OverlayPosition.Left)
+                _image = Imaging.Utils.MergeImage(_image, warningImg, Imaging.Utils.OverlayPosition.MiddleLeft)
             End If
             If Not (Me.ManuallyAttribute1 = False AndAlso Me.ManuallyAttribute2 = False AndAlso Me.ManuallyAttribute3 = False) OrElse Me.ManuallyAttribute4 = True Then
                 Dim filename As String = "Common\exclamation_128_red.png"
                 Dim warningImg As System.Drawing.Image = Imaging.Utils.Resize(Imaging.Utils.GetImage(filename), CInt(_image.Width / 6), CInt(_image.Height / 6), False)
-                _image = Imaging.Utils.MergeImage(_image, warningImg, Imaging.Utils.OverlayPosition.Right)
+                _image = Imaging.Utils.MergeImage(_image, warningImg, Imaging.Utils.OverlayPosition.MiddleRight)
             End If
             If Me.IsStartOfAuxSubBusbar Then
                 Dim filename As String = "Common\bubble_128.png"
                 Dim StartOfAuxBusbarImg As System.Drawing.Image = Imaging.Utils.Resize(Imaging.Utils.GetImage(filename), CInt(_image.Width / 6), CInt(_image.Height / 6), False)
-                _image = Imaging.Utils.MergeImage(_image, StartOfAuxBusbarImg, Imaging.Utils.OverlayPosition.BottomLeft)
+                _image = Imaging.Utils.MergeImage(_image, StartOfAuxBusbarImg, Imaging.Utils.OverlayPosition.LowerLeft)
             End If
 
             Return _image

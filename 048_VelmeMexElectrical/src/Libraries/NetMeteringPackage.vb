@@ -39,9 +39,9 @@ Public Class NetMeteringPackage
     ''' </summary>
     Public Sub Initialize() Implements DataTypes.INeedsInitialization.Initialize
         Dim [lib] As VelmeMex.Products.ProductsLibrary
-        [lib] = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.Cat_PVModule, VelmeMex.Libraries.LibraryType.Standard)
+        [lib] = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PVModules, VelmeMex.Libraries.LibraryType.Standard)
         libPVModuleModel = [lib].GetModel(libPVModuleModelGUID)
-        [lib] = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.Cat_PVInverter, VelmeMex.Libraries.LibraryType.Standard)
+        [lib] = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PVInverters, VelmeMex.Libraries.LibraryType.Standard)
         libPVinverterModel = [lib].GetModel(libPVinverterModelGUID)
     End Sub
 

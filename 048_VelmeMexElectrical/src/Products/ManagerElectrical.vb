@@ -34,14 +34,14 @@ Namespace Products
         Public Overrides ReadOnly Property ProductCategories As List(Of VelmeMex.Products.Categories)
             Get
                 Return New List(Of VelmeMex.Products.Categories) From {
-                    VelmeMex.Products.Categories.FD_Transformers,
-                    VelmeMex.Products.Categories.GEN_DieselGenerators,
-                    VelmeMex.Products.Categories.FD_UninterruptedPowerSystems,
-                    VelmeMex.Products.Categories.ROT_ElectricMotors,
-                    VelmeMex.Products.Categories.RE_PVModules,
-                    VelmeMex.Products.Categories.RE_PVInverters,
-                    VelmeMex.Products.Categories.BAT_Battery,
-                    VelmeMex.Products.Categories.ILU_Luminaires}
+                    VelmeMex.Products.Categories.Transformers,
+                    VelmeMex.Products.Categories.DieselGeneratorSets,
+                    VelmeMex.Products.Categories.UninteruptedPowerSupplies,
+                    VelmeMex.Products.Categories.ElectricMotors,
+                    VelmeMex.Products.Categories.PVModules,
+                    VelmeMex.Products.Categories.PVInverters,
+                    VelmeMex.Products.Categories.Batteries,
+                    VelmeMex.Products.Categories.Luminaires}
             End Get
         End Property
 
@@ -56,21 +56,21 @@ Namespace Products
             ' type that derives from another listed type must come before it.
             Select Case True
                 Case TypeOf table Is Products.BatteryTable
-                    Return VelmeMex.Products.Categories.BAT_Battery
+                    Return VelmeMex.Products.Categories.Batteries
                 Case TypeOf table Is Products.DieselGeneratorTable
-                    Return VelmeMex.Products.Categories.GEN_DieselGenerators
+                    Return VelmeMex.Products.Categories.DieselGeneratorSets
                 Case TypeOf table Is Products.ElectricMotorTable
-                    Return VelmeMex.Products.Categories.ROT_ElectricMotors
+                    Return VelmeMex.Products.Categories.ElectricMotors
                 Case TypeOf table Is Products.LuminaireTable
-                    Return VelmeMex.Products.Categories.ILU_Luminaires
+                    Return VelmeMex.Products.Categories.Luminaires
                 Case TypeOf table Is Products.PVModuleTable
-                    Return VelmeMex.Products.Categories.RE_PVModules
+                    Return VelmeMex.Products.Categories.PVModules
                 Case TypeOf table Is Products.PVInverterTable
-                    Return VelmeMex.Products.Categories.RE_PVInverters
+                    Return VelmeMex.Products.Categories.PVInverters
                 Case TypeOf table Is Products.TransformerTable
-                    Return VelmeMex.Products.Categories.FD_Transformers
+                    Return VelmeMex.Products.Categories.Transformers
                 Case TypeOf table Is Products.UPSTable
-                    Return VelmeMex.Products.Categories.FD_UninterruptedPowerSystems
+                    Return VelmeMex.Products.Categories.UninteruptedPowerSupplies
                 Case Else
                     ' Returns 0 for any table type not listed above.
                     Return 0
@@ -140,42 +140,42 @@ Namespace Products
         ''' </summary>
         Public Overrides Function GetNewTable(Category As VelmeMex.Products.Categories) As ModelTable
             Select Case Category
-                Case VelmeMex.Products.Categories.BAT_Battery
+                Case VelmeMex.Products.Categories.Batteries
                     Dim tbl = New BatteryTable()
                     tbl.Models.Add(New BatteryModel())
                     Return tbl
 
-                Case VelmeMex.Products.Categories.GEN_DieselGenerators
+                Case VelmeMex.Products.Categories.DieselGeneratorSets
                     Dim tbl = New DieselGeneratorTable()
                     tbl.Models.Add(New DieselGeneratorModel())
                     Return tbl
 
-                Case VelmeMex.Products.Categories.ROT_ElectricMotors
+                Case VelmeMex.Products.Categories.ElectricMotors
                     Dim tbl = New ElectricMotorTable()
                     tbl.Models.Add(New ElectricMotorModel())
                     Return tbl
 
-                Case VelmeMex.Products.Categories.ILU_Luminaires
+                Case VelmeMex.Products.Categories.Luminaires
                     Dim tbl = New LuminaireTable()
                     tbl.Models.Add(New LuminaireModel())
                     Return tbl
 
-                Case VelmeMex.Products.Categories.RE_PVModules
+                Case VelmeMex.Products.Categories.PVModules
                     Dim tbl = New PVModuleTable()
                     tbl.Models.Add(New PVModuleModel())
                     Return tbl
 
-                Case VelmeMex.Products.Categories.RE_PVInverters
+                Case VelmeMex.Products.Categories.PVInverters
                     Dim tbl = New PVInverterTable()
                     tbl.Models.Add(New PVInverterModel())
                     Return tbl
 
-                Case VelmeMex.Products.Categories.FD_Transformers
+                Case VelmeMex.Products.Categories.Transformers
                     Dim tbl = New TransformerTable()
                     tbl.Models.Add(New TransformerModel())
                     Return tbl
 
-                Case VelmeMex.Products.Categories.FD_UninterruptedPowerSystems
+                Case VelmeMex.Products.Categories.UninteruptedPowerSupplies
                     Dim tbl = New UPSTable()
                     tbl.Models.Add(New UPSModel())
                     Return tbl
@@ -208,7 +208,7 @@ Namespace Products
         Public Function FindMotor(phases As Integer, rvoltage As Integer,
                                      Optional tables As IEnumerable(Of ModelTable) = Nothing) As ElectricMotorTable
             ' When tables is Nothing, the search runs over the cached motor library.
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.ROT_ElectricMotors).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.ElectricMotors).Tables
 
             Dim tbl As ElectricMotorTable = Nothing
             ' The typed loop variable casts each element, so a table of another type throws
@@ -229,7 +229,7 @@ Namespace Products
         Public Function FindDieselGenerator(phases As Integer,
                                      Optional tables As IEnumerable(Of ModelTable) = Nothing) As DieselGeneratorTable
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.GEN_DieselGenerators).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.DieselGeneratorSets).Tables
 
             Dim tbl As DieselGeneratorTable = Nothing
             ' Matches on phases only and returns the first such table, or Nothing.
@@ -250,7 +250,7 @@ Namespace Products
                                 phases As Integer,
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -267,7 +267,7 @@ Namespace Products
         Public Function GetLowVoltageTransformers(
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -283,7 +283,7 @@ Namespace Products
         Public Function GetMediumVolatgeTransformers(
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -302,7 +302,7 @@ Namespace Products
                                 transformerType As TransformerTable.InsulationTypes,
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -319,7 +319,7 @@ Namespace Products
                                     phases As Integer,
                                     Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of UPSTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.FD_UninterruptedPowerSystems).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.UninteruptedPowerSupplies).Tables
 
             Dim tbl As New ExtendedList(Of UPSTable)
             For Each m As UPSTable In tables

@@ -349,11 +349,11 @@ Namespace Sketches
             ' top centre. The V arms end 2.5 above the stem's foot and 2.5 to each side of it.
             If trafo.SubNodes.Count = 0 AndAlso trafo.Pinakas IsNot Nothing Then
                 Dim FirstLine1End1 As gPoint = ItemTopCenter.TogPoint
-                Dim FirstLine1End2 As gPoint = FirstLine1End1.Polar(Math.Deg2Rad(270), BoxH / 4)
-                Dim P1S2Arc1End1 As gPoint = FirstLine1End1.Polar(Math.Deg2Rad(270), BoxH / 8).Polar(Math.Deg2Rad(180), BoxH / 8)
-                Dim P1S2Arc1End2 As gPoint = P1S2Arc1End1.Polar(Math.Deg2Rad(0), BoxH / 4)
+                Dim FirstLine1End2 As gPoint = FirstLine1End1.Polar(VelmeMex.Math.Util.DToR(270), BoxH / 4)
+                Dim P1S2Arc1End1 As gPoint = FirstLine1End1.Polar(VelmeMex.Math.Util.DToR(270), BoxH / 8).Polar(VelmeMex.Math.Util.DToR(180), BoxH / 8)
+                Dim P1S2Arc1End2 As gPoint = P1S2Arc1End1.Polar(VelmeMex.Math.Util.DToR(0), BoxH / 4)
                 ' The label starts 2 × TextH3 below the stem's foot and wraps to BoxW.
-                Dim RatioTextLoc As gPoint = FirstLine1End2.Polar(Math.Deg2Rad(270), TextH3 * 2)
+                Dim RatioTextLoc As gPoint = FirstLine1End2.Polar(VelmeMex.Math.Util.DToR(270), TextH3 * 2)
                 '---- 1. Add First Line
                 Dim Line1 As vdLine = Document.CreateLine(True, Constants.PenColors.RED, 0, "0", FirstLine1End1, FirstLine1End2)
                 fg.AddFigure(Line1)
@@ -463,7 +463,7 @@ Namespace Sketches
             If cable IsNot Nothing Then
                 Dim cableEf As String = $"{cable.Form}{vbCrLf}L = {cable.Length:N2} m  ΔU = {cable.DU:N2} %"
                 Dim text As vdMText = Document.CreateMultilineText(True, cableEf, p3c.TogPoint, TextH3, 200, 0, Constants.PenColors.MAGENTA, VectorDraw.Professional.Constants.VdConstHorJust.vdHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.vdVerCentered)
-                text.Rotation = Math.Deg2Rad(90)
+                text.Rotation = VelmeMex.Math.Util.DToR(90)
                 text.Update()
                 fg.AddFigure(text)
             End If

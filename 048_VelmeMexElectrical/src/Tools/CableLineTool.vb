@@ -346,7 +346,7 @@ Class CableLineTool
         Tab.Groups.Add(Group)
         Dim pCableTools As New PopupMenu("CableToolMode", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png")
 
-        Dim CreateCableButton As New OptionButton("CreateCable", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png", "CableMode", Tool.ToolSize.XLarge, "", Nothing, True)
+        Dim CreateCableButton As New OptionButton("CreateCable", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png", "CableMode", Tool.ToolSize.Large, "", Nothing, True)
         pCableTools.Tools.Add(CreateCableButton)
         Dim CableAddVertexButton As New OptionButton(Key:="CableAddVertex", Caption:=_Strings.LocalizedString("Tool_AddVertex"), ToolTip:=_Strings.LocalizedString("Tooltip_AddVertex"), SmallImageFile:="drawings\pline-vertex_add-16.png", LargeImageFile:="drawings\pline-vertex_add-32.png", ButtonGroup:="CableMode")
         pCableTools.Tools.Add(CableAddVertexButton)
@@ -389,8 +389,8 @@ Class CableLineTool
         tSet.Ribbon.Tabs.Add(Tab)
         Dim Group As New RibbonGroup(GroupKey:="GroupEditCableLine", Caption:=_Strings.LocalizedString("CableLine"))
         Tab.Groups.Add(Group)
-        Group.AddTool("CableAddVertexBtn", _Strings.LocalizedString("Tool_AddVertex"), _Strings.LocalizedString("Tooltip_AddVertex"), Tool.ToolType.Button, "drawings\pline-vertex_add-16.png", "drawings\pline-vertex_add-32.png", Tool.ToolSize.XLarge)
-        Group.AddTool("CableDeleteVertexBtn", _Strings.LocalizedString("Tool_DeleteVertex"), _Strings.LocalizedString("Tooltip_DeleteVertex"), Tool.ToolType.Button, "drawings\pline-vertex_delete-16.png", "drawings\pline-vertex_delete-32.png", Tool.ToolSize.XLarge)
+        Group.AddTool("CableAddVertexBtn", _Strings.LocalizedString("Tool_AddVertex"), _Strings.LocalizedString("Tooltip_AddVertex"), Tool.ToolType.Button, "drawings\pline-vertex_add-16.png", "drawings\pline-vertex_add-32.png", Tool.ToolSize.Large)
+        Group.AddTool("CableDeleteVertexBtn", _Strings.LocalizedString("Tool_DeleteVertex"), _Strings.LocalizedString("Tooltip_DeleteVertex"), Tool.ToolType.Button, "drawings\pline-vertex_delete-16.png", "drawings\pline-vertex_delete-32.png", Tool.ToolSize.Large)
 
         Return tSet
     End Function

@@ -173,9 +173,9 @@ Partial Public Class ElectricalTools
 
         ' The PV button images come from the product manager by product category, not from the
         ' symbol libraries. A different image for a category there changes these buttons too.
-        Dim ImageInverter As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Commercial_PV_and_Grid_Storage)
-        Dim ImageBattery As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Residential_Off_Grid)
-        Dim ImageString As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Commercial_PV)
+        Dim ImageInverter As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.PVInverters)
+        Dim ImageBattery As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Batteries)
+        Dim ImageString As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.PVModules)
 
         With g.Tools
             .Add(New StateButton(String.Format("{0}Tool", Enumerations.SymbolCategory.Energy_MeterNetMetering), "",
@@ -222,7 +222,7 @@ Partial Public Class ElectricalTools
     Private Function GetPvParksGroup() As RibbonGroup
         ' Only the base caption is localized. The " (Add-on)" suffix is appended as fixed text.
         Dim g As New RibbonGroup("GroupPV", String.Concat(_Strings.LocalizedString("GroupPV"), " (Add-on)"))
-        Dim ImageInverter As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Commercial_PV_and_Grid_Storage)
+        Dim ImageInverter As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.PVInverters)
         With g.Tools
             .Add(New StateButton("PV_InverterTool", "",
                  _Strings.LocalizedString("PV_Inverter"), ImageInverter, ImageInverter))
@@ -251,7 +251,7 @@ Partial Public Class ElectricalTools
     Private Function GetLegendsGroup() As RibbonGroup
         Dim g As New RibbonGroup("Legends", L("Legends", "Υπομνήματα"))
         Dim legendMenu As New PopupMenu("LegendTool", "", L("Legends", "Υπομνήματα"), "Architectural\legend_16.png", "Architectural\legend_32.png", Tool.ToolSize.Large)
-        legendMenu.Style = PopupMenu.DropDownStyle.MenuWithSections
+        legendMenu.Style = PopupMenu.DropDownStyle.Segmented
         ' The key suffix is the LegendType name, so this key is
         ' "SymbolsLegendToolDistinctSymbols". All three options pass "Legends" as their last
         ' argument.

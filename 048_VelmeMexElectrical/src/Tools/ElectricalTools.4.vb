@@ -119,7 +119,7 @@ Namespace Tools
                     'Set the model that is selected to the same with the same family or renewable energy type
                     If TypeOf selection(0) Is Battery_Symbol Then
                         Dim symbol As Battery_Symbol = selection(0)
-                        Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.Electrical_Batteries, _project.Batteries, _project)
+                        Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.Batteries, _project.Batteries, _project)
                         ' The form opens on the current model, and a change is recorded only on OK
                         ' with a model actually chosen.
                         If frm.ShowDialog(symbol.Model) = DialogResult.OK Then
@@ -130,7 +130,7 @@ Namespace Tools
                         End If
                     ElseIf TypeOf selection(0) Is Inverter_Symbol Then
                         Dim symbol As Inverter_Symbol = selection(0)
-                        Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.Electrical_PVInverters, _project.PVInverters, _project)
+                        Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.PVInverters, _project.PVInverters, _project)
                         If frm.ShowDialog(symbol.Model) = DialogResult.OK Then
                             Dim nModel As Products.PVInverterModel = frm.SelectedModel
                             If nModel IsNot Nothing Then
@@ -139,7 +139,7 @@ Namespace Tools
                         End If
                     ElseIf TypeOf selection(0) Is PVStringFloorPlan Then
                         Dim symbol As PVStringFloorPlan = selection(0)
-                        Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.Electrical_PVModules, _project.PVModules, _project)
+                        Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.PVModules, _project.PVModules, _project)
                         If frm.ShowDialog(symbol.Model) = DialogResult.OK Then
                             Dim nModel As Products.PVModuleModel = frm.SelectedModel
                             If nModel IsNot Nothing Then

@@ -94,7 +94,7 @@ Namespace Tools
 			' caption.
 			Dim _Group As New WindowsForms.Toolsets.RibbonGroup("GroupPower", _Strings.LocalizedString("GroupPower"))
 			' Only the PV inverter button below uses this image.
-			Dim SmallIcon As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.ProductType)
+			Dim SmallIcon As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.PVInverters)
 
 			With _Group.Tools
                 ' Each tool key is the enum member's name plus "Tool", because String.Format

@@ -178,14 +178,14 @@ Friend Class EquipmentTool
         If Selection.Count = 1 Then
 
             If TypeOf Selection(0) Is Battery_Symbol Then
-                imageName = Manager.Instance.ImageName(VelmeMex.Products.Categories.Battery)
+                imageName = Manager.Instance.ImageName(VelmeMex.Products.Categories.Batteries)
                 Props.AddRange({"Name", "Room", "Battery", "ManufacturerName", "ModelSeries", "ModelFamily", "ModelName", "ModelDimensions",
                                "Weight", "Capacity", "NumberOfModules", "RatedVoltage", "VoltageRange",
                                "Point", "Elevation", "Angle",
                                "Color", "Transparency", "LegendVisible", "LegendAngle", "LegendPoint", "LegendTextHeight"})
 
             ElseIf TypeOf Selection(0) Is Inverter_Symbol Then
-                imageName = Manager.Instance.ImageName(VelmeMex.Products.Categories.Inverter)
+                imageName = Manager.Instance.ImageName(VelmeMex.Products.Categories.PVInverters)
                 Props.AddRange({"Name", "Room", "Inverter", "ManufacturerName", "ModelSeries", "ModelFamily", "ModelName", "ModelDimensions", "Weight", "P_dcr",
                                 "NumberOfMPPTs", "InputsPerMPPT",
                                 "V_dcr", "MPPT_DCVoltageRange", "V_start", "P_MPPT_max", "I_MPPT_max", "I_MPPT_scmax", "P_acr", "Smax", "I_AC_max", "V_acr", "Efficiency",

@@ -389,7 +389,7 @@ Partial Public Class pnlDistribution
         PanelTree.EndUpdate()
     End Sub
 
-    Public ReadOnly Property PanelTree As TreeView Implements ISetsHistoryCheckPoints.PanelTree
+    Public ReadOnly Property PanelTree As System.Windows.Forms.TreeView Implements ISetsHistoryCheckPoints.PanelTree
         Get
             Return MyTree
         End Get

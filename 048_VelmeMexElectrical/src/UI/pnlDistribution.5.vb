@@ -52,7 +52,7 @@ Partial Public Class pnlDistribution
                 PopupMenuView.Tools.Add(ToolPanelsViewPanel)
                 PopupMenuView.Tools.Add(ToolPanelsViewLayer)
                 PopupMenuView.Tools.Add(ToolPanelsViewAlpha)
-                PopupMenuView.Style = PopupMenu.DropDownStyle.DropDownMenu
+                PopupMenuView.Style = PopupMenu.DropDownStyle.Standard
 
 #End Region
 
@@ -190,9 +190,9 @@ Partial Public Class pnlDistribution
                 Dim PanelName = "electrical\panel_yellow.png"
                 ' LV equipment icons come from the product manager by category, so these buttons
                 ' match the icons used for those products elsewhere.
-                Dim TransformerName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.TransformerLV)
-                Dim GeneratorName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Generator)
-                Dim UPSName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.UPS)
+                Dim TransformerName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Transformers)
+                Dim GeneratorName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.DieselGeneratorSets)
+                Dim UPSName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.UninteruptedPowerSupplies)
                 LvGroup.AddTool(New Button("AddPinakasLV", "", Me("ToolTipAddPanelLV"),
                      PanelName, PanelName, Tool.ToolSize.Medium, , True))
                 LvGroup.AddTool(New Button("AddTransformerLV", "", Me("ToolTipAddTransformerLV"),
@@ -205,8 +205,8 @@ Partial Public Class pnlDistribution
                 Dim PvGroup As New RibbonGroup("DistributionPV", Me("GroupPV"))
                 ' The PV buttons take their icons from the Inverter and Battery categories in the
                 ' same way.
-                Dim PVName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Inverter)
-                Dim BatteryName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Battery)
+                Dim PVName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.PVInverters)
+                Dim BatteryName = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.Batteries)
                 PvGroup.AddTool(New Button("AddInverter", "", Me("ToolTipAddInverter"),
                 PVName, PVName, Tool.ToolSize.Medium, , True))
                 PvGroup.AddTool(New Button("AddBattery", "", Me("ToolTipAddBattery"),

@@ -378,7 +378,7 @@ Public Partial Class pnlElectricalGeneral
                 'Add ToolSet for All Libraries
                 Dim RibbGroupAllLibraries As New RibbonGroup("GroupLibraries", _strings("GroupLibraries"))
                 RibbGroupAllLibraries.AddTool("OpenLibraries", _strings("Libraries"), _strings("Libraries_Tooltip"), _
-                                              Tool.ToolType.FormTrigger, "Common\libraries_32.png",
+                                              Tool.ToolType.Button, "Common\libraries_32.png",
                                                "Common\libraries_32.png", Tool.ToolSize.Large, True)
 
                 ' "TabGeneral" is the same tab key passed to the engineers panel and used in
@@ -436,7 +436,7 @@ Public Partial Class pnlElectricalGeneral
                                                        ' under "Def" plus the name. For example,
                                                        ' Transformers also gets DefTransformers.
                                                        ' SetNodeAppearanceAsDefault relies on this pairing.
-                                                       lImageList.Images.Add($"Def{c.ToString}", Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.BottomRight))
+                                                       lImageList.Images.Add($"Def{c.ToString}", Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.LowerRight))
                                                    End Sub)
         Return lImageList
     End Function
@@ -734,12 +734,12 @@ Public Partial Class pnlElectricalGeneral
         Dim cat As Categories = Manager.Instance.GetModelTableCategory(table)
         If _Project.ElectricalSettings.IsDefault(table) Then
             lOK = False
-            reason = ModelTable.CannotRemoveReason.Default
+            reason = ModelTable.CannotRemoveReason.IsDefaultFamily
         Else
             Dim lUsages = _Project.TableUsages(table)
             If lUsages.Count > 0 Then
                 lOK = False
-                reason = ModelTable.CannotRemoveReason.IsUsedInModel
+                reason = ModelTable.CannotRemoveReason.IsUsedInProject
             Else
                 If cat = Categories.ElectricMotors Then
                     ' A motor table rated exactly 400 or 230 can never be removed, however many
@@ -747,22 +747,22 @@ Public Partial Class pnlElectricalGeneral
                     ' allowed.
                     If DirectCast(table, ElectricMotorTable).RatedVoltage = 400 Or DirectCast(table, ElectricMotorTable).RatedVoltage = 230 Then
                         lOK = False
-                        reason = ModelTable.CannotRemoveReason.OnlyOneOfItsKind
+                        reason = ModelTable.CannotRemoveReason.Is400vMotors
                         Exit Sub
                     End If
                 End If
-                If cat = Categories.DieselGenerators Then
+                If cat = Categories.DieselGeneratorSets Then
                     If DirectCast(table, DieselGeneratorTable).RatedVoltage <= 1000 Then
                         If _Project.DieselGeneratorSets.ToList.Where(Function(t) t.RatedVoltage < 1000).Count = 1 Then
                             lOK = False
-                            reason = ModelTable.CannotRemoveReason.OnlyLowVoltageGenerator
+                            reason = ModelTable.CannotRemoveReason.IsUniqueFamilyLVGenerator
                             Exit Sub
                         End If
                     End If
                     If DirectCast(table, DieselGeneratorTable).RatedVoltage > 1000 Then
                         If _Project.DieselGeneratorSets.ToList.Where(Function(t) t.RatedVoltage > 1000).Count = 1 Then
                             lOK = False
-                            reason = ModelTable.CannotRemoveReason.OnlyMediumVoltageGenerator
+                            reason = ModelTable.CannotRemoveReason.IsUniqueFamilyMVGenerator
                             Exit Sub
                         End If
                     End If
@@ -776,14 +776,14 @@ Public Partial Class pnlElectricalGeneral
                     If DirectCast(table, TransformerTable).V1 <= 1 Then
                         If _Project.Transformers.ToList.Where(Function(t) t.V1 <= 1).Count = 1 Then
                             lOK = False
-                            reason = ModelTable.CannotRemoveReason.OnlyLowVoltageTransformer
+                            reason = ModelTable.CannotRemoveReason.IsUniqueFamilyLVTransformer
                             Exit Sub
                         End If
                     End If
                     If DirectCast(table, TransformerTable).V1 > 1 Then
                         If _Project.Transformers.ToList.Where(Function(t) t.V1 > 1).Count = 1 Then
                             lOK = False
-                            reason = ModelTable.CannotRemoveReason.OnlyMediumVoltageTransformer
+                            reason = ModelTable.CannotRemoveReason.IsUniqueFamilyMVTransformer
                             Exit Sub
                         End If
                     End If

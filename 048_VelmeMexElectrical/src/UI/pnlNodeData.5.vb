@@ -265,7 +265,7 @@ Partial Public Class pnlNodeData
     End Sub
 
     Private Sub btnSelectTransformerModel_Click(sender As Object, e As EventArgs) Handles btnSelectTransformerModel.Click
-        Dim f As New frmSelectProjectProducts(Categories.Transformer, _pnlDistribution.Project.Transformers, _pnlDistribution.Project)
+        Dim f As New frmSelectProjectProducts(Categories.Transformers, _pnlDistribution.Project.Transformers, _pnlDistribution.Project)
         ' The dialog opens on the current model. Any result other than OK leaves the element
         ' unchanged. ActiveTransformer must be set.
         If f.ShowDialog(ActiveTransformer.Model) <> DialogResult.OK Then Exit Sub
@@ -282,7 +282,7 @@ Partial Public Class pnlNodeData
     End Sub
 
     Private Sub btnSelectGeneratorModel_Click(sender As Object, e As EventArgs) Handles btnSelectGeneratorModel.Click
-        Dim f As New frmSelectProjectProducts(Categories.DieselGenerator, _pnlDistribution.Project.DieselGeneratorSets, _pnlDistribution.Project)
+        Dim f As New frmSelectProjectProducts(Categories.DieselGeneratorSets, _pnlDistribution.Project.DieselGeneratorSets, _pnlDistribution.Project)
         If f.ShowDialog(ActiveGenerator.Model) <> DialogResult.OK Then Exit Sub
 
         Dim mdl As DieselGeneratorModel = f.SelectedModel
@@ -298,7 +298,7 @@ Partial Public Class pnlNodeData
     Private Sub btnSelectMVGeneratorModel_Click(sender As Object, e As EventArgs) Handles btnSelectMVGeneratorModel.Click
         ' MV generators pick from the same diesel generator category and project list as LV
         ' generators.
-        Dim f As New frmSelectProjectProducts(Categories.DieselGenerator, _pnlDistribution.Project.DieselGeneratorSets, _pnlDistribution.Project)
+        Dim f As New frmSelectProjectProducts(Categories.DieselGeneratorSets, _pnlDistribution.Project.DieselGeneratorSets, _pnlDistribution.Project)
         If f.ShowDialog(ActiveMVGenerator.Model) <> DialogResult.OK Then Exit Sub
 
         Dim mdl As DieselGeneratorModel = f.SelectedModel
@@ -312,7 +312,7 @@ Partial Public Class pnlNodeData
     End Sub
 
     Private Sub btnSelectInverterModel_Click(sender As Object, e As EventArgs) Handles btnSelectInverterModel.Click
-        Dim f As New frmSelectProjectProducts(Categories.Inverter, _pnlDistribution.Project.PVInverters, _pnlDistribution.Project)
+        Dim f As New frmSelectProjectProducts(Categories.PVInverters, _pnlDistribution.Project.PVInverters, _pnlDistribution.Project)
         If f.ShowDialog(ActiveInverter.Model) <> DialogResult.OK Then Exit Sub
 
         Dim mdl As PVInverterModel = f.SelectedModel
@@ -343,7 +343,7 @@ Partial Public Class pnlNodeData
     End Sub
 
     Private Sub btnSelectBatteryModel_Click(sender As Object, e As EventArgs) Handles btnSelectBatteryModel.Click
-        Dim f As New frmSelectProjectProducts(Categories.Battery, _pnlDistribution.Project.Batteries, _pnlDistribution.Project)
+        Dim f As New frmSelectProjectProducts(Categories.Batteries, _pnlDistribution.Project.Batteries, _pnlDistribution.Project)
         If f.ShowDialog(ActiveBattery.Model) <> DialogResult.OK Then Exit Sub
 
         Dim mdl As BatteryModel = f.SelectedModel
@@ -357,7 +357,7 @@ Partial Public Class pnlNodeData
     End Sub
 
     Private Sub btnSelectUPSModel_Click(sender As Object, e As EventArgs) Handles btnSelectUPSModel.Click
-        Dim f As New frmSelectProjectProducts(Categories.UPS, _pnlDistribution.Project.UninteruptedPowerSupplies, _pnlDistribution.Project)
+        Dim f As New frmSelectProjectProducts(Categories.UninteruptedPowerSupplies, _pnlDistribution.Project.UninteruptedPowerSupplies, _pnlDistribution.Project)
         If f.ShowDialog(ActiveUPS.Model) <> DialogResult.OK Then Exit Sub
 
         Dim mdl As UPSModel = f.SelectedModel
@@ -372,7 +372,7 @@ Partial Public Class pnlNodeData
     End Sub
 
     Private Sub btnSelectPVModuleModel_Click(sender As Object, e As EventArgs) Handles btnSelectPVModuleModel.Click
-        Dim f As New frmSelectProjectProducts(Categories.PVModule, _pnlDistribution.Project.PVModules, _pnlDistribution.Project)
+        Dim f As New frmSelectProjectProducts(Categories.PVModules, _pnlDistribution.Project.PVModules, _pnlDistribution.Project)
         If f.ShowDialog(ActivePVString.Model) <> DialogResult.OK Then Exit Sub
 
         Dim mdl As PVModuleModel = f.SelectedModel

@@ -480,23 +480,23 @@ Public MustInherit Class AirTerminal
     ''' <summary>
     ''' The ducts that end at the element.
     ''' </summary>
-    Public Function GetIncomingPipes() As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableWithAccessories.GetIncomingPipes
+    Public Function GetIncomingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableWithAccessories.GetIncomingPipes
         Return ConnectedPipes.Where(Function(p) p.ToElement Is Me).ToList
     End Function
 
     ''' <summary>
     ''' The ducts that start at the element.
     ''' </summary>
-    Public Function GetOutgoingPipes() As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableWithAccessories.GetOutgoingPipes
+    Public Function GetOutgoingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableWithAccessories.GetOutgoingPipes
         Return ConnectedPipes.Where(Function(p) p.FromElement Is Me).ToList
     End Function
 
-    Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of ConnectionPipe) = Nothing) As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableWithAccessories.GetConnectedPipes
+    Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of Piping.Elements.ConnectionPipe) = Nothing) As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableWithAccessories.GetConnectedPipes
         Dim excluded = If(excludedPipes, New List(Of ConnectionPipe))
         Return GetIncomingPipes().Concat(GetOutgoingPipes()).Where(Function(p) Not excluded.Contains(p)).ToList
     End Function
 
-    Public Function GetDistinctPipeRoutes() As IEnumerable(Of PipeRoute) Implements IPipeConnectableWithAccessories.GetDistinctPipeRoutes
+    Public Function GetDistinctPipeRoutes() As IEnumerable(Of Piping.Elements.PipeRoute) Implements IPipeConnectableWithAccessories.GetDistinctPipeRoutes
         Return GetConnectedPipes().Select(Function(p) p.PipeRoute).Where(Function(pr) pr IsNot Nothing).Distinct.ToList
     End Function
 

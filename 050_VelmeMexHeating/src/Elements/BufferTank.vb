@@ -1141,7 +1141,7 @@ Public Class BufferTank
 #Region " Not In Use "
 
 
-    Public Overloads Function GetSketch3DWithoutPipeAccessories(Document As VectorDraw.Professional.vdObjects.vdDocument, selected As Boolean, AddArrows As Boolean, lAssemblyView As Boolean) As Architectural.Sketches.Sketch
+    Public Overloads Function GetSketch3DWithoutPipeAccessories(Document As VectorDraw.Professional.vdObjects.vdDocument, selected As Boolean, AddArrows As Boolean, lAssemblyView As Boolean) As Architectural.Sketches.Sketch Implements IPipeConnectable.GetSketch3DWithoutPipeAccessories
         Return (New Heating.Sketches.BufferTankSketcher(Document)).GetSketch3DWithoutPipeAccessories(Document, Me, selected, lAssemblyView)
 
     End Function
@@ -1155,6 +1155,15 @@ Public Class BufferTank
     ''' These are the accessory lists used for product references and quantities. The order is a1,
     ''' a2, b1, b2, b3, b4.
     ''' </summary>
+    ''' <summary>
+    ''' No filter: every accessory family may be placed on the tank's ports.
+    ''' </summary>
+    Public ReadOnly Property AccessoriesFilter As IPipeAccessoryFamilyFilter Implements IHasAccessories.AccessoriesFilter
+        Get
+            Return Nothing
+        End Get
+    End Property
+
     Public ReadOnly Property ListsWithAccessories As IEnumerable(Of PipeAccessoryCollection) Implements IHasAccessories.ListsWithAccessories
         Get
             Dim res = New ExtendedList(Of PipeAccessoryCollection)
@@ -1240,7 +1249,7 @@ Public Class BufferTank
     ''' The negated floor elevation is passed here, while ElementMatrix adds Floor.Elevation to port
     ''' Z. Floor must be set.
     ''' </summary>
-    Public Function GetConnectionPoints(status As ConnectionPoint.Status, pairing As ConnectionPoint.Pairing) As IEnumerable(Of ConnectionPoint)
+    Public Function GetConnectionPoints(status As ConnectionPoint.Status, pairing As ConnectionPoint.Pairing) As IEnumerable(Of ConnectionPoint) Implements IPipeConnectable.GetConnectionPoints
         Dim res = Me.PipeLinks.GetPoints(status, pairing, -Me.Floor.Elevation)
         Return res
 
@@ -1250,7 +1259,7 @@ Public Class BufferTank
     ''' <summary>
     ''' Holds at most one pipe: the first pipe of the incoming route that ends at this tank.
     ''' </summary>
-    Public Function GetIncomingPipes() As IEnumerable(Of ConnectionPipe)
+    Public Function GetIncomingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectable.GetIncomingPipes
         Dim res As New ExtendedList(Of ConnectionPipe)
 
         If Me.IncomingPipeRoute IsNot Nothing Then
@@ -1269,7 +1278,7 @@ Public Class BufferTank
     ''' Collects every pipe in the zone-1 route and then the zone-2 route whose FromElement is this
     ''' tank.
     ''' </summary>
-    Public Function GetOutgoingPipes() As IEnumerable(Of ConnectionPipe)
+    Public Function GetOutgoingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectable.GetOutgoingPipes
         Dim res As New ExtendedList(Of ConnectionPipe)
 
 
@@ -1295,7 +1304,7 @@ Public Class BufferTank
     ''' Nothing for excludedPipes is treated as an empty list. Incoming pipes come before outgoing
     ''' pipes.
     ''' </summary>
-    Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of ConnectionPipe) = Nothing) As IEnumerable(Of ConnectionPipe) Implements IPipeConnectable.GetConnectedPipes
+    Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of Piping.Elements.ConnectionPipe) = Nothing) As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectable.GetConnectedPipes
         Dim res As New ExtendedList(Of ConnectionPipe)
         If excludedPipes Is Nothing Then excludedPipes = New List(Of ConnectionPipe)
 
@@ -1314,7 +1323,7 @@ Public Class BufferTank
     ''' <summary>
     ''' Contains at most the incoming route.
     ''' </summary>
-    Public Function GetDistinctPipeRoutes() As IEnumerable(Of PipeRoute) Implements IPipeConnectable.GetDistinctPipeRoutes
+    Public Function GetDistinctPipeRoutes() As IEnumerable(Of Piping.Elements.PipeRoute) Implements IPipeConnectable.GetDistinctPipeRoutes
         Dim res As New ExtendedList(Of PipeRoute)
         If Me.IncomingPipeRoute IsNot Nothing Then res.Add(Me.IncomingPipeRoute)
         Return res
@@ -1323,7 +1332,7 @@ Public Class BufferTank
     ''' <summary>
     ''' The tank is always a distributor node, whatever the fluid.
     ''' </summary>
-    Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.All) As HydronicNodeTypes Implements IPipeConnectable.GetHydronicNodeType
+    Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Undefined) As HydronicNodeTypes Implements IPipeConnectable.GetHydronicNodeType
         Return HydronicNodeTypes.Distributor
     End Function
 

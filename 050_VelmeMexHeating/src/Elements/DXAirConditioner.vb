@@ -922,7 +922,7 @@ Namespace Elements
         ''' Only water pipes of this element's own route are scanned. At most one incoming pipe is
         ''' returned: the first one ending here.
         ''' </summary>
-        Public Overridable Function GetIncomingPipes() As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableElement.GetIncomingPipes
+        Public Overridable Function GetIncomingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableElement.GetIncomingPipes
             Dim result As New ExtendedList(Of ConnectionPipe)
             If Me.PipeRoute IsNot Nothing Then
                 For Each pipe As ConnectionPipe In Me.PipeRoute.GetPipes(PipeRunningFluid.Water)
@@ -939,7 +939,7 @@ Namespace Elements
         ''' At most one outgoing pipe is returned: the first water pipe of the own route starting
         ''' here.
         ''' </summary>
-        Public Overridable Function GetOutgoingPipes() As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableElement.GetOutgoingPipes
+        Public Overridable Function GetOutgoingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableElement.GetOutgoingPipes
             Dim result As New ExtendedList(Of ConnectionPipe)
             If Me.PipeRoute IsNot Nothing Then
                 For Each pipe As ConnectionPipe In Me.PipeRoute.GetPipes(PipeRunningFluid.Water)
@@ -955,7 +955,7 @@ Namespace Elements
         ''' <summary>
         ''' Nothing for excludedPipes means nothing is excluded.
         ''' </summary>
-        Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of ConnectionPipe) = Nothing) As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableElement.GetConnectedPipes
+        Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of Piping.Elements.ConnectionPipe) = Nothing) As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableElement.GetConnectedPipes
             Dim result As New ExtendedList(Of ConnectionPipe)
             If excludedPipes Is Nothing Then excludedPipes = New List(Of ConnectionPipe)
             For Each pipe As ConnectionPipe In Me.GetIncomingPipes
@@ -967,13 +967,13 @@ Namespace Elements
             Return result
         End Function
 
-        Public Overridable Function GetDistinctPipeRoutes() As IEnumerable(Of PipeRoute) Implements IPipeConnectableElement.GetDistinctPipeRoutes
+        Public Overridable Function GetDistinctPipeRoutes() As IEnumerable(Of Piping.Elements.PipeRoute) Implements IPipeConnectableElement.GetDistinctPipeRoutes
             Dim result As New ExtendedList(Of PipeRoute)
             If Me.PipeRoute IsNot Nothing Then result.Add(Me.PipeRoute)
             Return result
         End Function
 
-        Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Water) As HydronicNodeTypes Implements IPipeConnectableElement.GetHydronicNodeType
+        Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Undefined) As HydronicNodeTypes Implements IPipeConnectableElement.GetHydronicNodeType
             Return HydronicNodeTypes.AirConditioner
         End Function
 

@@ -689,7 +689,7 @@ Namespace Elements
         ''' <summary>
         ''' The supply pipe of the emitter's route that ends here; at most one.
         ''' </summary>
-        Public Overridable Function GetIncomingPipes() As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableWithAccessories.GetIncomingPipes
+        Public Overridable Function GetIncomingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableWithAccessories.GetIncomingPipes
             Dim cnpis As New ExtendedList(Of ConnectionPipe)
             If PipeRoute IsNot Nothing Then
                 For Each cnpi In PipeRoute.GetPipes(PipeRunningFluid.Supply)
@@ -702,7 +702,7 @@ Namespace Elements
         ''' <summary>
         ''' The return pipe of the emitter's route that starts here; at most one.
         ''' </summary>
-        Public Overridable Function GetOutgoingPipes() As IEnumerable(Of ConnectionPipe) Implements IPipeConnectableWithAccessories.GetOutgoingPipes
+        Public Overridable Function GetOutgoingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableWithAccessories.GetOutgoingPipes
             Dim cnpis As New ExtendedList(Of ConnectionPipe)
             If PipeRoute IsNot Nothing Then
                 For Each cnpi In PipeRoute.GetPipes(PipeRunningFluid.Return)
@@ -712,7 +712,7 @@ Namespace Elements
             Return cnpis
         End Function
 
-        Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of ConnectionPipe) = Nothing) As IEnumerable(Of ConnectionPipe) _
+        Public Function GetConnectedPipes(Optional excludedPipes As IEnumerable(Of Piping.Elements.ConnectionPipe) = Nothing) As IEnumerable(Of Piping.Elements.ConnectionPipe) _
             Implements IPipeConnectableWithAccessories.GetConnectedPipes
             Dim cnpis As New ExtendedList(Of ConnectionPipe)
             If excludedPipes Is Nothing Then excludedPipes = New List(Of ConnectionPipe)
@@ -722,13 +722,13 @@ Namespace Elements
             Return cnpis
         End Function
 
-        Public Overridable Function GetDistinctPipeRoutes() As IEnumerable(Of PipeRoute) Implements IPipeConnectableWithAccessories.GetDistinctPipeRoutes
+        Public Overridable Function GetDistinctPipeRoutes() As IEnumerable(Of Piping.Elements.PipeRoute) Implements IPipeConnectableWithAccessories.GetDistinctPipeRoutes
             Dim prs As New ExtendedList(Of PipeRoute)
             If PipeRoute IsNot Nothing Then prs.Add(PipeRoute)
             Return prs
         End Function
 
-        Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Supply) As HydronicNodeTypes _
+        Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Undefined) As HydronicNodeTypes _
             Implements IPipeConnectableWithAccessories.GetHydronicNodeType
             Return HydronicNodeTypes.Normal
         End Function

@@ -575,6 +575,16 @@ Namespace Elements
                 GetSketch3DWithoutPipeAccessories(Document, Me, selected, lAssemblyView)
         End Function
 
+        ''' <summary>
+        ''' No filter: every accessory family may be placed on the generator's ports.
+        ''' </summary>
+        Public Overridable ReadOnly Property AccessoriesFilter As IPipeAccessoryFamilyFilter _
+            Implements IPipeConnectableWithAccessories.AccessoriesFilter
+            Get
+                Return Nothing
+            End Get
+        End Property
+
         Public Overridable ReadOnly Property ListsWithAccessories As IEnumerable(Of PipeAccessoryCollection) _
             Implements IPipeConnectableWithAccessories.ListsWithAccessories
             Get
@@ -673,7 +683,7 @@ Namespace Elements
         End Function
 
 
-        Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Supply) _
+        Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Undefined) _
             As HydronicNodeTypes Implements IPipeConnectable.GetHydronicNodeType
             Return HydronicNodeTypes.Normal
         End Function

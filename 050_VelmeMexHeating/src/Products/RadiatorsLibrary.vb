@@ -180,20 +180,20 @@ Public Class RadiatorsLibrary
             Return
         End If
 
-        Dim doc As New Xml.XmlDocument
+        Dim doc As New System.Xml.XmlDocument
         doc.Load(filename)
 
-        Dim root As Xml.XmlElement = doc.DocumentElement
+        Dim root As System.Xml.XmlElement = doc.DocumentElement
         If root IsNot Nothing Then
 
-            Dim [lib] As Xml.XmlElement = doc.CreateElement("RadiatorsLibrary")
+            Dim [lib] As System.Xml.XmlElement = doc.CreateElement("RadiatorsLibrary")
             ' Only the first root attribute moves to the new root, and its value is overwritten as
             ' the type; any other root attributes are dropped.
-            Dim attr As Xml.XmlAttribute = root.Attributes.Item(0)
+            Dim attr As System.Xml.XmlAttribute = root.Attributes.Item(0)
             attr.Value = "Products.RadiatorsLibrary"
 
-            Dim child As Xml.XmlNode = root.FirstChild
-            Dim nextNode As Xml.XmlNode
+            Dim child As System.Xml.XmlNode = root.FirstChild
+            Dim nextNode As System.Xml.XmlNode
 
             While child IsNot Nothing
                 nextNode = child.NextSibling
@@ -255,13 +255,13 @@ Public Class RadiatorsLibrary
         ' The file is rewritten only when its stored accessory version is older, and the table
         ' updater receives the old version so it knows which changes to apply.
         If projectVersion < CurrentPipeAccessoriesSchemaVersion Then
-            Dim doc As New Xml.XmlDocument
+            Dim doc As New System.Xml.XmlDocument
             doc.Load(Filename)
-            Dim versionNode As Xml.XmlNode = doc.SelectSingleNode(".//PipeAccessoriesSchemaVersion")
+            Dim versionNode As System.Xml.XmlNode = doc.SelectSingleNode(".//PipeAccessoriesSchemaVersion")
             versionNode.InnerText = CurrentPipeAccessoriesSchemaVersion.ToString
             Dim updater As VelmeMex.Products.ProductsUpdater = VelmeMex.Products.Manager.Instance.GetProductsUpdater(VelmeMex.Products.Categories.PipeAccessories)
             If updater IsNot Nothing Then
-                Dim tableNodes As Xml.XmlNodeList = doc.SelectNodes("./PipeAccessories/PipeAccessories_Item")
+                Dim tableNodes As System.Xml.XmlNodeList = doc.SelectNodes("./PipeAccessories/PipeAccessories_Item")
                 If tableNodes IsNot Nothing AndAlso tableNodes.Count > 0 Then
                     success = updater.UpdateModelTables(projectVersion, tableNodes, errors)
                 End If
@@ -282,16 +282,16 @@ Public Class RadiatorsLibrary
 
             Try
 
-                Dim doc As New Xml.XmlDocument
+                Dim doc As New System.Xml.XmlDocument
                 doc.Load(projectFile)
 
                 'Check schema version
-                Dim versionNode As Xml.XmlNode = doc.SelectSingleNode(".//SchemaVersion")
+                Dim versionNode As System.Xml.XmlNode = doc.SelectSingleNode(".//SchemaVersion")
                 Dim schemaVersion As New Version(0, 0, 0, 0)
                 If versionNode IsNot Nothing Then
                     schemaVersion = New Version(versionNode.InnerText)
                 Else
-                    versionNode = doc.CreateNode(Xml.XmlNodeType.Element, "", "SchemaVersion", "")
+                    versionNode = doc.CreateNode(System.Xml.XmlNodeType.Element, "", "SchemaVersion", "")
                     versionNode.InnerText = schemaVersion.ToString
                     doc.DocumentElement.AppendChild(versionNode)
                 End If
@@ -307,7 +307,7 @@ Public Class RadiatorsLibrary
                 '==========================================================================================================
                 ' Model Tables
                 '==========================================================================================================
-                Dim tableNodes As Xml.XmlNodeList = doc.SelectNodes("./Tables/Tables_Item")
+                Dim tableNodes As System.Xml.XmlNodeList = doc.SelectNodes("./Tables/Tables_Item")
                 If tableNodes IsNot Nothing AndAlso tableNodes.Count > 0 Then
                     UpdateModelTables(schemaVersion, tableNodes, errors)
                 End If
@@ -325,11 +325,11 @@ Public Class RadiatorsLibrary
             Return success
         End Function
 
-        Private Function ApplyVersion_1_0_0_1_Changes(ByVal doc As Xml.XmlDocument, ByVal errors As String) As Boolean
+        Private Function ApplyVersion_1_0_0_1_Changes(ByVal doc As System.Xml.XmlDocument, ByVal errors As String) As Boolean
 
             ' This accepts both the old ProductsLibrary root and a root already named
             ' RadiatorsLibrary, so a rerun does not fail here.
-            Dim context As Xml.XmlNode = doc.SelectSingleNode("/ProductsLibrary")
+            Dim context As System.Xml.XmlNode = doc.SelectSingleNode("/ProductsLibrary")
             If context IsNot Nothing Then
                 'Rename Root Element
                 XMLUtil.RenameRootNode(context, "RadiatorsLibrary")
@@ -341,10 +341,10 @@ Public Class RadiatorsLibrary
             context.Attributes("type").Value = "Products.RadiatorsLibrary"
 
             'Piping Accessories Products Changes
-            Dim accessoriesNodeList As Xml.XmlNodeList = doc.SelectNodes("/ProductsLibrary/Accessories/Accessories_Item")
-            Dim newAccessoriesNode As Xml.XmlNode = XMLUtil.AddSubNode(context, "PipeAccessories", "", "", "")
-            For Each accNode As Xml.XmlNode In accessoriesNodeList
-                Dim newNode As Xml.XmlNode = accNode.CloneNode(True)
+            Dim accessoriesNodeList As System.Xml.XmlNodeList = doc.SelectNodes("/ProductsLibrary/Accessories/Accessories_Item")
+            Dim newAccessoriesNode As System.Xml.XmlNode = XMLUtil.AddSubNode(context, "PipeAccessories", "", "", "")
+            For Each accNode As System.Xml.XmlNode In accessoriesNodeList
+                Dim newNode As System.Xml.XmlNode = accNode.CloneNode(True)
                 newAccessoriesNode.AppendChild(newNode)
                 XMLUtil.RenameNode(newNode, "PipeAccessories_Item")
                 newNode.Attributes("type").Value = "Products.PipeAccessoryTable"
@@ -353,7 +353,7 @@ Public Class RadiatorsLibrary
                 RenameNode(newNode, "./Comments", "Notes")
 
                 'Rename Accessories Models
-                For Each accDetailNode As Xml.XmlNode In newNode.SelectNodes("./Models/Details_Item")
+                For Each accDetailNode As System.Xml.XmlNode In newNode.SelectNodes("./Models/Details_Item")
                     XMLUtil.RenameNode(accDetailNode, "Models_Item")
                     accDetailNode.Attributes("type").Value = "Products.PipeAccessoryModel"
                     Dim switch As Boolean = True
@@ -392,8 +392,8 @@ Public Class RadiatorsLibrary
                 RemoveNode(accNode)
             Next
 
-            Dim radiatorModelsNodeList As Xml.XmlNodeList = doc.SelectNodes("//*[type='Products.RadiatorModel']")
-            For Each mdlNode As Xml.XmlNode In radiatorModelsNodeList
+            Dim radiatorModelsNodeList As System.Xml.XmlNodeList = doc.SelectNodes("//*[type='Products.RadiatorModel']")
+            For Each mdlNode As System.Xml.XmlNode In radiatorModelsNodeList
                 RenameNode(mdlNode, "./BuiltInValve_Family", "BuiltInValve_Τable")
                 RenameNode(mdlNode, "./BuiltInValve_Detail", "BuiltInValve_Model")
 
@@ -403,7 +403,7 @@ Public Class RadiatorsLibrary
 
         End Function
 
-        Public Overrides Function UpdateModelTables(fileVersion As Version, tableNodes As Xml.XmlNodeList, ByRef errors As String) As Boolean
+        Public Overrides Function UpdateModelTables(fileVersion As Version, tableNodes As System.Xml.XmlNodeList, ByRef errors As String) As Boolean
             ' No per-table changes exist for this library yet, so this always reports success.
             Return True
 

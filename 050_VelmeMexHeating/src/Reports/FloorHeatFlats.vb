@@ -188,7 +188,7 @@ Namespace Reports
             InitializeHeaderFooterForProjectReport(_doc, New VelmeMex.Documents.Image(_RS.LogoForHeader, -1, True, HorizontalAlignments.Left), _RS.Footer, _RS.DateToString, _project.FullName, s1, s2)
         End Sub
 
-        Public Event FillStatusChanged(sender As Object, e As Integer) Implements IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
     End Class
 End Namespace

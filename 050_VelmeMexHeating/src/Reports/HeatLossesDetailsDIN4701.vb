@@ -27,7 +27,7 @@ Namespace Reports
         Private _Building As VelmeMex.Architectural.Elements.Building
         Private _HRooms As IList(Of Room)
 
-        Public Event FillStatusChanged(ByVal r As IDeferredProduction) Implements IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
         ''' <summary>Δημιουργία τμήματος αναφοράς για τις απώλειες θερμότητας κατά DIN4701</summary>
         ''' <param name="document">Έγγραφο</param>

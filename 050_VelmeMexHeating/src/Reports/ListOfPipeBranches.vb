@@ -162,7 +162,7 @@ Namespace Reports
 
         End Sub
 
-        Public Event FillStatusChanged(ByVal obj As IDeferredProduction) Implements IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
     End Class
 
 End Namespace

@@ -168,7 +168,7 @@ Namespace Reports
 #End Region
 
 
-        Public Event FillStatusChanged(Sender As Object, Status As Documents.DeferredActionStatus) Implements Documents.IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As Documents.IDeferredProduction.FillStatusChangedEventHandler Implements Documents.IDeferredProduction.FillStatusChanged
 
     End Class
 

@@ -15,7 +15,7 @@ Namespace Reports
         Private _Altitude As Single
         Private _Openings As New List(Of OpeningType)
 
-        Public Event FillStatusChanged(ByVal FillPercentage As Single) Implements IDeferredProduction.FillStatusChanged
+        Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
         Public Sub New(ByVal Document As Document, ByVal Project As HeatingProject)
             MyBase.New("", Nothing, , -1.0F)

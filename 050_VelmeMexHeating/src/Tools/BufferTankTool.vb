@@ -49,7 +49,7 @@ Namespace Tools
 
         'Ο BufferTankTool ενημερώνει τον χειριστή-φορέα (τον main form) ότι πρέπει να κάνει refresh το ribbon
         'Ο main form διαμοιράζει την ενημέρωση στους διάφορους tool ελεγκτές του
-        Public Event UpdateVisualisedToolset() Implements ITool.UpdateVisualisedToolset
+        Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 #End Region
         Protected mouseUpEventArgs As System.Windows.Forms.MouseEventArgs
         Private ReadOnly flatManager As Architectural.UI.FlatManager

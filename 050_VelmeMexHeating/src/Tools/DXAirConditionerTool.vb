@@ -61,7 +61,7 @@ Namespace Tools
 #Region "ITool Events"
 		Public Event Deactivate(obj As List(Of Element)) Implements ITool.Deactivate
 		Public Event UndoableCommand(obj As Undo.Command) Implements ITool.UndoableCommand
-		Public Event UpdateVisualisedToolset(obj As Toolset) Implements ITool.UpdateVisualisedToolset
+		Public Event UpdateVisualisedToolset As ITool.UpdateVisualisedToolsetEventHandler Implements ITool.UpdateVisualisedToolset
 #End Region
 
 #Region "ITool Constructors"

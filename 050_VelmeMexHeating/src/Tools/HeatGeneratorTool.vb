@@ -56,7 +56,7 @@ Namespace Tools
 
         Public Event Deactivate(ElementsCreated As List(Of Architectural.Elements.Element)) Implements Architectural.Tools.ITool.Deactivate
         Public Event UndoableCommand(cmd As Undo.Command) Implements Architectural.Tools.ITool.UndoableCommand
-        Public Event UpdateVisualisedToolset() Implements Architectural.Tools.ITool.UpdateVisualisedToolset
+        Public Event UpdateVisualisedToolset As Architectural.Tools.ITool.UpdateVisualisedToolsetEventHandler Implements Architectural.Tools.ITool.UpdateVisualisedToolset
 
 
 #Region "Constructor"

@@ -456,8 +456,7 @@ Namespace Tools
 			Return New List(Of VelmeMex.WindowsForms.Toolsets.RibbonGroup)
 		End Function
 
-		Public Event UndoableCommand As IEditingTools.UndoableCommandEventHandler _
-			Implements IEditingTools.UndoableCommand
+		' The UndoableCommand event is declared with the others in HeatingExtraTools.vb.
 
 
 		Public Function FormAttributeValues() As Dictionary(Of String, String) _

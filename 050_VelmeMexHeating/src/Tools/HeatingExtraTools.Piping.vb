@@ -18,10 +18,7 @@ Namespace Tools
   Partial Public Class HeatingExtraTools
     Implements Architectural.Tools.IEditingTools
 
-    Public Event UndoableCommand As Architectural.Tools.IEditingTools.UndoableCommandEventHandler Implements Architectural.Tools.IEditingTools.UndoableCommand
-    Public Event SetActiveTool As Architectural.Tools.IEditingTools.SetActiveToolEventHandler Implements Architectural.Tools.IEditingTools.SetActiveTool
-    Public Event Generic As Architectural.Tools.IEditingTools.GenericEventHandler Implements Architectural.Tools.IEditingTools.Generic
-    Public Event ResketchElements As Architectural.Tools.IEditingTools.ResketchElementsEventHandler Implements Architectural.Tools.IEditingTools.ResketchElements
+    ' The events (UndoableCommand, SetActiveTool, Generic, ResketchElements) are declared in HeatingExtraTools.vb.
 
     Public Function Action(cmd As String, arg As Object) As Object Implements Architectural.Tools.IEditingTools.Action
       ' Commands are compared in lower case with the invariant culture, so every Case label must

@@ -41,7 +41,7 @@ Public Class pnlFCUSettings
     End Sub
 
     Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged
-    Public Event GenericEvent(sender As Object, command As String, e As EventArgs) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 
     Public ReadOnly Property HelpTopic As String = "project/parameters/fcu-settings" Implements IHasHelp.HelpTopic
 
@@ -118,8 +118,8 @@ Public Class pnlFCUSettings
         MyToolset.UpdateToolState(ToolKey, e)
     End Sub
 
-    Public Event GetTool(Finder As Object, e As GetToolEventArgs) Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Private Event DeleteRibbonGroup(Sender As Object, e As RibbonGroupEventArgs) Implements IHasToolSet.DeleteRibbonGroupTools
     Public Event FocusRibbonTab(Sender As Object, e As HasObjectEventArgs) Implements IHasToolSet.FocusRibbonTab
 

@@ -23,9 +23,9 @@ Public Class pnlFloorHeatingSettings
     Private _FHeatSettings As VelmeMex.Heating.FloorHeatingSettings
     Private _Units As Units
     Public Event DataChanged(ByVal chg As Undo.Command, ByVal d As Object) Implements Undo.IDataChanger.DataChanged
-    Public Event GenericEvent(ByVal cmd As String, ByVal arg As Object) Implements IRaisesGenericEvent.GenericEvent
-    Public Event GetTool(ByVal sender As System.Object, ByVal arg As VelmeMex.WindowsForms.Toolsets.GetToolArgs) Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ByVal sender As System.Object, ByVal e As VelmeMex.WindowsForms.Toolsets.UpdateVisualisedToolsetEventArgs) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Private Event DeleteRibbonGroup(ByVal cmdname As String, ByVal groupname As String) Implements IHasToolSet.DeleteRibbonGroupTools
     Public Event FocusRibbonTab(ByVal Tabname As String) Implements IHasToolSet.FocusRibbonTab
     Private _HelpTopic As String = "project/parameters/floor-heating-settings"

@@ -15,7 +15,7 @@ Namespace UI
 
 
 #Region "Generic Event"
-    Public Event GenericEvent(sender As Object, e As GenericEventArgs) Implements IRaisesGenericEvent.GenericEvent
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 
 #End Region
 

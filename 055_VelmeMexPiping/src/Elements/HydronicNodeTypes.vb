@@ -11,5 +11,10 @@ Public Enum HydronicNodeTypes
    LoopEmitter
    StopEnd   'A node at the end of a branch without any other elements connected except a cap-plug
    NotConsider  'these nodes properties are not considered for Hydraulics calculations
+   ' Kinds the heating elements report for themselves.
+   Normal       'An ordinary consumer node: an emitter or a generator on its own route
+   Distributor  'A node that hands the flow on to several routes, such as a buffer tank
+   AirConditioner 'The water side of an air conditioner
+   Source       'A heat source fed by a consumer circuit, balanced as if it were a consumer
 End Enum
 End Namespace

@@ -1813,6 +1813,14 @@ Namespace Tools
             RiserColumn = 1
             BranchPipe = 2
             FlexibleAirDuct = 3
+            ' Names the heating tools use for the same kinds: a heating pipe, a single supply or return
+            ' pipe and a pipe joining two elements are drawn as loop pipes, an air duct as a flexible duct.
+            Pipe = LoopPipe
+            HeatingPipe = LoopPipe
+            ConnectionPipe = LoopPipe
+            SupplyPipe = LoopPipe
+            ReturnPipe = LoopPipe
+            AirDuct = FlexibleAirDuct
         End Enum
 
         Public Enum RiserDirections

@@ -65,7 +65,7 @@ Public Class pnlHandoverReport
                 ' The key must match the "printhandoverreport60364" entry in Action, or the button
                 ' does nothing.
                 documentsGroup.AddTool("printhandoverreport60364", "Καταγραφή στοιχείων", "Καταγραφή στοιχείων σύμφωνα με το ΕΛΟΤ 60364",
-                                       VelmeMex.WindowsForms.Toolsets.Tool.ToolType.btnCommand, "Electrical\ep_32.png", "Electrical\ep_32.png",
+                                       VelmeMex.WindowsForms.Toolsets.Tool.ToolType.Button, "Electrical\ep_32.png", "Electrical\ep_32.png",
                                        WindowsForms.Toolsets.Tool.ToolSize.Large, True)
                 _Toolset.Ribbon.Tab("TabHandoverReport").AddGroups(documentsGroup)
             End If

@@ -488,7 +488,7 @@ Public Class pnlInstallationsGeneral
                                                            ' Every category needs both keys.
                                                            ' SetNodeAppearanceAsDefault turns an image key such
                                                            ' as "Transformer" into "DefTransformer".
-                                                           .Images.Add("Def" & c.ToString, Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.NW))
+                                                           .Images.Add("Def" & c.ToString, Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.UpperLeft))
                                                        End Sub)
 
         End With
@@ -929,51 +929,51 @@ Public Class pnlInstallationsGeneral
 
         If _Project.ElectricalSettings.IsDefault(table) Then
             lOK = False
-            reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseTableIsDefaultModel
+            reason = ModelTable.CannotRemoveReason.IsDefaultFamily
         Else
             Dim nCount As Integer = _Project.TableUsages(table).Count
             If nCount > 0 Then
                 lOK = False
-                reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseTableIsUsedByModels
+                reason = ModelTable.CannotRemoveReason.IsUsedInProject
 
             Else
-                If cat = Categories.ElectricMotor Then
+                If cat = Categories.ElectricMotors Then
                     ' A motor table with a RatedVoltage of 400 is refused here whenever it gets
                     ' past the default and usage checks.
                     If CType(table, ElectricMotorTable).RatedVoltage = 400 Then
                         lOK = False
-                        reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseItIsTheLastDCGeneratorTable
+                        reason = ModelTable.CannotRemoveReason.Is400vMotors
                         Exit Sub
                     End If
                 End If
 
-                If cat = Categories.DieselGenerator Then
+                If cat = Categories.DieselGeneratorSets Then
                     ' Keeps at least one generator table on each side of 1000. For example, with
                     ' one set rated 400 and one rated 20000, neither can be removed. With two sets
                     ' rated 400, either one can go.
                     If CType(table, DieselGeneratorTable).RatedVoltage <= 1000 AndAlso _Project.DieselGeneratorSets.Where(Function(t) t.RatedVoltage < 1000).Count = 1 Then
                         lOK = False
-                        reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseItIsTheLastGeneratorTable
+                        reason = ModelTable.CannotRemoveReason.IsUniqueFamilyLVGenerator
                         Exit Sub
                     End If
                     If CType(table, DieselGeneratorTable).RatedVoltage > 1000 AndAlso _Project.DieselGeneratorSets.Where(Function(t) t.RatedVoltage > 1000).Count = 1 Then
                         lOK = False
-                        reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseItIsTheLastMVGeneratorTable
+                        reason = ModelTable.CannotRemoveReason.IsUniqueFamilyMVGenerator
                         Exit Sub
                     End If
                 End If
 
-                If cat = Categories.Transformer Then
+                If cat = Categories.Transformers Then
                     ' Same rule for transformers, split at a V1 of 1: the only table at or below 1
                     ' and the only table above 1 both stay.
                     If CType(table, TransformerTable).V1 <= 1 AndAlso _Project.Transformers.Where(Function(t) t.V1 <= 1).Count = 1 Then
                         lOK = False
-                        reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseItIsTheLastTransformerTable
+                        reason = ModelTable.CannotRemoveReason.IsUniqueFamilyLVTransformer
                         Exit Sub
                     End If
                     If CType(table, TransformerTable).V1 > 1 AndAlso _Project.Transformers.Where(Function(t) t.V1 > 1).Count = 1 Then
                         lOK = False
-                        reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseItIsTheLastMVTransformerTable
+                        reason = ModelTable.CannotRemoveReason.IsUniqueFamilyMVTransformer
                     Else
 
                     End If

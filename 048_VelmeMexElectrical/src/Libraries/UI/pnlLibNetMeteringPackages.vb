@@ -567,7 +567,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
 
         Select Case Propdata.Path.ToLowerInvariant
             Case "pvmodulemodelname"
-                Dim frmselectproducts As New frmSelectLibProducts(_units, frmSelectLibProducts.Modes.Selection, Application.Current.Language, VelmeMex.Products.Categories.PV_Module)
+                Dim frmselectproducts As New frmSelectLibProducts(_units, frmSelectLibProducts.Modes.SelectModel, Application.Current.Language, VelmeMex.Products.Categories.PVModules)
                 ' The current model is passed to the dialog as the starting selection.
                 If frmselectproducts.ShowDialog(_ActivePackage.libPVModuleModel) = DialogResult.OK Then
                     Dim NewModel = CType(frmselectproducts.SelectedModel, PVModuleModel)
@@ -578,7 +578,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
                     End If
                 End If
             Case "pvinvertermodelname"
-                Dim frmselectproducts As New frmSelectLibProducts(_units, frmSelectLibProducts.Modes.Selection, Application.Current.Language, VelmeMex.Products.Categories.PV_Inverter)
+                Dim frmselectproducts As New frmSelectLibProducts(_units, frmSelectLibProducts.Modes.SelectModel, Application.Current.Language, VelmeMex.Products.Categories.PVInverters)
                 If frmselectproducts.ShowDialog(_ActivePackage.libPVinverterModel) = DialogResult.OK Then
                     Dim NewModel = CType(frmselectproducts.SelectedModel, PVInverterModel)
                     If NewModel IsNot Nothing Then

@@ -104,13 +104,13 @@ Public Class pnlLibYDKEPersonnel_OLD
                 tabLibraries.Groups.Add(RibbonGroups.GetLibraryExportGroup(Application.Current.Language, Nothing, False, False, False))
 
                 Dim grpEmployees As New RibbonGroup("PersonnelEdit", "Διαχείριση προσωπικού")
-                grpEmployees.AddTool("AddPictureFromFile", "Εικόνα από αρχείο", "", Tool.ToolType.Action, "Common\ImageFromFile32.png", "Common\ImageFromFile32.png",
-                                     Tool.ToolSize.ImageAndText, True)
-                grpEmployees.AddTool("AddPictureFromClipboard", "Εικόνα από το πρόχειρο", "", Tool.ToolType.Action, "Common\ImageFromClipboard32.png",
+                grpEmployees.AddTool("AddPictureFromFile", "Εικόνα από αρχείο", "", Tool.ToolType.Button, "Common\ImageFromFile32.png", "Common\ImageFromFile32.png",
+                                     Tool.ToolSize.Normal, True)
+                grpEmployees.AddTool("AddPictureFromClipboard", "Εικόνα από το πρόχειρο", "", Tool.ToolType.Button, "Common\ImageFromClipboard32.png",
                                      "Common\ImageFromClipboard32.png",
-                                     Tool.ToolSize.ImageAndText, True)
-                grpEmployees.AddTool("DeletePicture", "Διαγραφή εικόνας", "", Tool.ToolType.Action, "Common\person_delete_32.png", "Common\person_delete_32.png",
-                                     Tool.ToolSize.ImageAndText, True)
+                                     Tool.ToolSize.Normal, True)
+                grpEmployees.AddTool("DeletePicture", "Διαγραφή εικόνας", "", Tool.ToolType.Button, "Common\person_delete_32.png", "Common\person_delete_32.png",
+                                     Tool.ToolSize.Normal, True)
                 tabLibraries.Groups.Add(grpEmployees)
 
                 _Toolset.Ribbon.AddTabs(tabLibraries)

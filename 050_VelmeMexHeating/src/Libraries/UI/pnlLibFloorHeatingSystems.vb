@@ -31,7 +31,7 @@ Public Class pnlLibFloorHeatingSystems
 
     Public Event DataChanged(ByVal cmd As Undo.Command, ByVal sender As Object) Implements Undo.IDataChanger.DataChanged
     Public Event GenericEvent(ByVal sender As Object, ByVal EventType As String, ByRef EventArgument As Object) Implements IRaisesGenericEvent.GenericEvent
-    Public Event GetTool(ByVal sender As Object, ByVal ToolKey As String, ByVal PropertyName As String, ByRef Value As Object) Implements Toolsets.IHasToolSet.GetTool
+    Public Event GetTool As Toolsets.IHasToolSet.GetToolEventHandler Implements Toolsets.IHasToolSet.GetTool
     Public Event UpdateVisualisedToolset(sender As Object, PreserveTabs As Boolean) Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
     Public Event FocusRibbonTab(sender As Object, TabKey As String) Implements Toolsets.IHasToolSet.FocusRibbonTab
     Private Event DeleteRibbonGroup(ToolKeys As String()) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools

@@ -168,7 +168,7 @@ Public Class BurnersList
 
     End Sub
 
-    Public Event FillStatusChanged(Filled As Boolean) Implements IDeferredProduction.FillStatusChanged
+    Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged
 
 #End Region
 

@@ -46,9 +46,9 @@ Public Class pnlBuildingSummary
 
 #Region "Fields"
 
-    Public Event GenericEvent(sender As Object, ByVal e As VelmeMex.TSystem.GenericEventArgs) Implements VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
-    Public Event GetTool(ToolKey As String, ByVal e As ToolStateChangedEventArgs) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset() Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
+    Public Event GenericEvent As VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEventEventHandler Implements VelmeMex.WindowsForms.IRaisesGenericEvent.GenericEvent
+    Public Event GetTool As VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetToolEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
     Public Event FocusRibbonTab(TabKey As String) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.FocusRibbonTab
     Public Event DeleteRibbonGroupTools(RibbonGroupKey As String) Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
 

@@ -26,9 +26,9 @@ Public Class pnlViewCoolingLoadProfiles
 
 #Region "Events & Properties"
 
-    Public Event GenericEvent(ByVal Caller As Object, ByVal Subject As String, ByVal Info As Object) Implements IRaisesGenericEvent.GenericEvent
-    Public Event GetTool(ByVal ToolKey As String, ByVal PropertyName As String, ByRef ReturnValue As Object) Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ByVal ToolKey As String, ByVal e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
+    Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event FocusRibbonTab(ByVal TabKey As String) Implements IHasToolSet.FocusRibbonTab
     Public Event DeleteRibbonGroupTools(Keys As List(Of String)) Implements IHasToolSet.DeleteRibbonGroupTools
 

@@ -11,7 +11,7 @@ Public Class pnlViewZoneAndRoomsPeaks
     Implements IReceivesActions
 
     Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
-    Public Event UpdateVisualisedToolset(ByVal ToolKey As String, ByVal e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateVisualisedToolset
+    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event FocusRibbonTab(obj As String) Implements IHasToolSet.FocusRibbonTab
     Public Event DeleteRibbonGroupTools(ByVal ToolsetTabKey As String, ByVal GroupKey As String) Implements IHasToolSet.DeleteRibbonGroupTools
 
