@@ -140,7 +140,7 @@ Public Class ElectricalDesignApplication
     Public Overrides ReadOnly Property LibrariesForm As Libraries.WindowsForms.frmRefLibraries
         Get
             If _librariesForm Is Nothing Then
-                Return New Libraries.WindowsForms.frmRefLibraries()
+                Return New frmRefLibraries()
             End If
             Return _librariesForm
         End Get
@@ -218,7 +218,7 @@ Public Class ElectricalDesignApplication
         ' result is reported as UserCanceled.
         If Not Electrical.LicensingUtils.InTrialEdition Then
             Select Case Project.ElectricalSettings.Standard
-                Case Electrical.Elements.ElectricalStandard.EN50000, Electrical.Elements.ElectricalStandard.EN50000YB
+                Case Electrical.ElectricalStandard.IEC60364, Electrical.ElectricalStandard.BS7671
                     If Not Electrical.LicensingUtils.HasInternationalStandardsModule Then
                         retOpenResult = Project.OpenProjectResult.UserCanceled
                         Return Nothing
@@ -242,7 +242,7 @@ Public Class ElectricalDesignApplication
         Return Project
     End Function
 
-    Protected Overrides Function GetNewMainForm() As frmProjectMain
+    Protected Overrides Function GetNewMainForm() As MainForms.frmProjectMain
         Return New WindowsForms.ElectricalDesign.frmProjectMain()
     End Function
 
@@ -250,8 +250,8 @@ Public Class ElectricalDesignApplication
 
         ' The standard is asked for before the template question, so cancelling it aborts both
         ' paths. With a template, the project is built from the template file.
-        Dim standard As Electrical.Elements.ElectricalStandard = SelectStandard()
-        If standard = Electrical.Elements.ElectricalStandard.None Then Return Nothing
+        Dim standard As Electrical.ElectricalStandard = SelectStandard()
+        If standard = Electrical.ElectricalStandard.None Then Return Nothing
         Dim r As Electrical.ElectricalProject = Nothing
 
         If chooseTemplate Then
@@ -273,17 +273,17 @@ Public Class ElectricalDesignApplication
         Return r
     End Function
 
-    Private Function SelectStandard() As Electrical.Elements.ElectricalStandard
+    Private Function SelectStandard() As Electrical.ElectricalStandard
         ' Under unit tests no dialog is shown and nothing is written to settings.
-        If TSystem.UnitTestsUtil.InUnitTests Then Return Electrical.Elements.ElectricalStandard.EN50000YB
+        If TSystem.UnitTestsUtil.InUnitTests Then Return Electrical.ElectricalStandard.BS7671
         Dim frm As New Electrical.UI.frmSelectProjectStandard
-        If frm.ShowDialog <> DialogResult.OK Then Return Electrical.Elements.ElectricalStandard.None
+        If frm.ShowDialog <> DialogResult.OK Then Return Electrical.ElectricalStandard.None
         Dim standard = frm.SelectedStandard
         SaveSelectedStandardToSettings(standard)
         Return standard
     End Function
 
-    Private Sub SaveSelectedStandardToSettings(standard As Electrical.Elements.ElectricalStandard)
+    Private Sub SaveSelectedStandardToSettings(standard As Electrical.ElectricalStandard)
         Dim settings = Electrical.ElectricalAppSettings.Load()
         ' The settings file is written only when the standard changes.
         If standard = settings.ProjectStandard Then Return
@@ -341,19 +341,19 @@ Public Class ElectricalDesignApplication
     ''' </summary>
     Public Overrides Function GetAllSettingsFilesAndLoadActions() As IEnumerable(Of SettingsFileLoadAction)
         Dim actions = New List(Of SettingsFileLoadAction)
-        actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("recentprojects"), AddressOf Projects.RecentList.Load))
+        actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("recentprojects"), AddressOf VelmeMex.Projects.RecentList.Load))
         actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("settings"), AddressOf AppSettings.LoadFromDisk))
         actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("electricalappsettings"), AddressOf Electrical.ElectricalAppSettings.Load))
         ' The lambda reads MainForm.FocusedPanel when the action runs, not when this list is
         ' built.
-        actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("controlssettings"), Sub() WindowsForms.ElectricalDesign.ControlsSettings.LoadSettings(MainForm.FocusedPanel)))
+        actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("controlssettings"), Sub() WindowsForms.ControlsSettings.LoadSettings(MainForm.FocusedPanel)))
         actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("elementsListSettings"), AddressOf Architectural.UI.frmElementsList.Settings.Load))
         actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("lastcheckforupdates"), Sub() UpdatesChecker.NeedToCheckForUpdates(Name)))
         actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("reportsettings"), AddressOf VelmeMex.Reports.Settings.Load))
         actions.Add(New SettingsFileLoadAction(Folders.GetAppDataFolder("unit_settings"), AddressOf VelmeMex.UnitSettings.Load))
         ' These two entries use GetAppDataRootVelmeMexFolder, not GetAppDataFolder like the
         ' others.
-        actions.Add(New SettingsFileLoadAction(Applications.Folders.GetAppDataRootVelmeMexFolder("building_model_settings"), AddressOf Architectural.UI.ModelSettings.LoadFromDisk))
+        actions.Add(New SettingsFileLoadAction(Applications.Folders.GetAppDataRootVelmeMexFolder("building_model_settings"), AddressOf Architectural.ModelSettings.LoadFromDisk))
         actions.Add(New SettingsFileLoadAction(Applications.Folders.GetAppDataRootVelmeMexFolder("libraries\settings"), AddressOf Libraries.Settings.LoadFromDisk))
         Return actions
     End Function

@@ -51,7 +51,7 @@ Public Class frmProjectMain
         Dim project = CType(_Project, Electrical.ElectricalProject)
         Dim s = project.ElectricalSettings.Standard.ToString()
         ' EL60364 gets a Greek label. Every other standard shows its enum name, e.g. "EN50000".
-        If project.ElectricalSettings.Standard = Electrical.Elements.ElectricalStandard.EL60364 Then s = "ΕΛΟΤ 60364"
+        If project.ElectricalSettings.Standard = Electrical.ElectricalStandard.ELOT60364 Then s = "ΕΛΟΤ 60364"
         ribbonTabs.Add(New RibbonTab("TabElectricalDistribution", $"{strings.LocalizedString("TabElectricalDistribution")}, {s}", GetType(Electrical.UI.pnlDistribution).Name))
         ribbonTabs.Add(New RibbonTab("TabGeneral", strings.LocalizedString("TabGeneralData"), GetType(Electrical.UI.pnlElectricalGeneral).Name))
         Return ribbonTabs
@@ -66,7 +66,7 @@ Public Class frmProjectMain
         Dim Project2 = CType(Project, Electrical.ElectricalProject)
         Select Case key
             Case GetType(VelmeMex.Applications.MainForms.pnlStartPage).Name
-                ctrl = New VelmeMex.Applications.MainForms.pnlStartPage()
+                ctrl = New pnlStartPage()
             Case GetType(Architectural.UI.pnlBuildingModel).Name
                 ' Each panel gets its own ElectricalTools instance for the same project.
                 ctrl = New Architectural.UI.pnlBuildingModel(Project2.Building, Nothing, ContainerPanel, New Electrical.Tools.ElectricalTools(Project2))
@@ -102,7 +102,7 @@ Public Class frmProjectMain
         End Select
         If mdbfile.Trim = "" Then Exit Sub
         Dim converter = New Electrical.ProjectConverter(mdbfile, Application.Current.FileExtension)
-        Dim frm = New frmProjectConversionWizard(converter, Application.Current.Language, MainForms.FormsApplication.Current.RecentProjects)
+        Dim frm = New frmProjectConversionWizard(converter, Application.Current.Language, MainForms.FormsApplication.Current.RecentProjects, False)
         frm.ShowDialog()
     End Sub
 

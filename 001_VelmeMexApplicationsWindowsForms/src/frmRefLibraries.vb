@@ -66,7 +66,7 @@ Public Class frmRefLibraries
 		ff.Add(GetType(pnlLibElectricalSymbols).Name, Function() New pnlLibElectricalSymbols)
 		ff.Add(GetType(pnlDescriptions).Name, Function() New pnlDescriptions(Libraries.Descriptions.ElectricalCategories, True))
 		ff.Add(GetType(pnlLibCircuits).Name, Function() New pnlLibCircuits)
-		ff.Add(GetType(pnlEngineers).Name, Function() New pnlEngineers(pnlEngineers.PanelMode.ControlPanel, Nothing, "TabGeneral", False))
+		ff.Add(GetType(pnlEngineers).Name, Function() New pnlEngineers(pnlEngineers.PanelMode.Library, Nothing, "TabGeneral", False))
 		ff.Add(GetType(Products.UI.pnlLibProducts).Name, Function() New Products.UI.pnlLibProducts(Manager.Instance.ProductCategories.ToArray, ""))
 		ff.Add(GetType(pnlLibWeatherFiles).Name, Function() New pnlLibWeatherFiles)
 

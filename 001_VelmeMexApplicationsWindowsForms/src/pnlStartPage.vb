@@ -22,7 +22,7 @@ Public Class pnlStartPage
 			Case "reportsettings"
 				' Settings are reloaded each time the panel is created.
 				Dim S As Settings = Settings.Load
-				Dim Panel As Control = New VelmeMex.Reports.Win.pnlEditSettings(S, pnlEditSettings.Modes.OnlyDefaults, False)
+				Dim Panel As Control = New VelmeMex.Reports.Win.pnlEditSettings(S, pnlEditSettings.Modes.ApplicationSettings, False)
 				Panel.BackColor = Color.White
 				Return Panel
 		End Select

@@ -81,43 +81,43 @@ Partial Public Class HeatingProject
 
 #Region "Piping"
 
-    Public ReadOnly Property RiserSettings As VelmeMex.Piping.RiserSettings
+    Public ReadOnly Property RiserSettings As VelmeMex.Piping.RiserSettings Implements IProjectWithPiping.RiserSettings
         Get
             Return _RiserSettings
         End Get
     End Property
 
-    Public ReadOnly Property HydronicTreeSettings As VelmeMex.Piping.HydronicTreeSettings
+    Public ReadOnly Property HydronicTreeSettings As VelmeMex.Piping.HydronicTreeSettings Implements IProjectWithPiping.HydronicTreeSettings
         Get
             Return _HydronicTreeSettings
         End Get
     End Property
 
-    Public ReadOnly Property PipeSettings As VelmeMex.Piping.PipeSettings
+    Public ReadOnly Property PipeSettings As VelmeMex.Piping.PipeSettings Implements IProjectWithPiping.PipeSettings
         Get
             Return _PipeSettings
         End Get
     End Property
 
-    Public ReadOnly Property PipeRoutes As IList(Of VelmeMex.Piping.Elements.PipeRoute)
+    Public ReadOnly Property PipeRoutes As IList(Of VelmeMex.Piping.Elements.PipeRoute) Implements IProjectWithPiping.PipeRoutes
         Get
             Return _PipeRoutes
         End Get
     End Property
 
-    Public ReadOnly Property RiserColumns As IList(Of VelmeMex.Piping.Elements.RiserColumn)
+    Public ReadOnly Property RiserColumns As IList(Of VelmeMex.Piping.Elements.RiserColumn) Implements IProjectWithPiping.RiserColumns
         Get
             Return _RiserColumns
         End Get
     End Property
 
-    Public ReadOnly Property HydronicTree As VelmeMex.Piping.HydronicTree
+    Public ReadOnly Property HydronicTree As VelmeMex.Piping.HydronicTree Implements IProjectWithPiping.HydronicTree
         Get
             Return _HydronicTree
         End Get
     End Property
 
-    Public ReadOnly Property DefaultValues As VelmeMex.Piping.IDefaultValues
+    Public ReadOnly Property DefaultValues As VelmeMex.Piping.IDefaultValues Implements IProjectWithPiping.DefaultValues
         Get
             ' Created on first access and then reused, so every caller shares the same
             ' instance.
@@ -126,7 +126,7 @@ Partial Public Class HeatingProject
         End Get
     End Property
 
-    Public ReadOnly Property PipesCollection(pipeType As PipeTable.TubeType) As ExtendedList(Of PipeTable)
+    Public ReadOnly Property PipesCollection(pipeType As PipeTable.TubeType) As ExtendedList(Of PipeTable) Implements IProjectWithPiping.PipesCollection
         Get
             If pipeType = PipeTable.TubeType.FlexiblePipe Then
                 Return FlexiblePipes
@@ -142,7 +142,7 @@ Partial Public Class HeatingProject
         End Get
     End Property
 
-    Public ReadOnly Property ApplicationID As VelmeMex.Applications.IDs
+    Public ReadOnly Property ApplicationID As VelmeMex.Applications.IDs Implements IProjectWithPiping.ApplicationID
         Get
             Return VelmeMex.Applications.IDs.Heating
         End Get
@@ -153,7 +153,7 @@ Partial Public Class HeatingProject
     ''' tuple holds (child, parent). A route can match only one pair, because its ToElement must
     ''' equal a unique dictionary key, so result.Add never meets a duplicate route.
     ''' </summary>
-    Public Function GetPipeRoutesConnectingElements(Optional floor As Architectural.Elements.Floor = Nothing) As Dictionary(Of VelmeMex.Piping.Elements.PipeRoute, VelmeMex.TSystem.Tuple(Of Architectural.Elements.Element, Architectural.Elements.Element))
+    Public Function GetPipeRoutesConnectingElements(Optional floor As Architectural.Elements.Floor = Nothing) As Dictionary(Of VelmeMex.Piping.Elements.PipeRoute, VelmeMex.TSystem.Tuple(Of Architectural.Elements.Element, Architectural.Elements.Element)) Implements IProjectWithPiping.GetPipeRoutesConnectingElements
         Dim result As New Dictionary(Of VelmeMex.Piping.Elements.PipeRoute, VelmeMex.TSystem.Tuple(Of Architectural.Elements.Element, Architectural.Elements.Element))
         For Each pair As KeyValuePair(Of Architectural.Elements.Element, Architectural.Elements.Element) In GetConnectedElements(floor)
             For Each route As VelmeMex.Piping.Elements.PipeRoute In PipeRoutes
@@ -217,7 +217,7 @@ Partial Public Class HeatingProject
                     For Each emitter As Elements.HeatEmitter In route.HeatEmitters
                         If emitter Is element Then Return route.FromElement
                     Next
-                Case VelmeMex.Piping.Elements.PipeRoute.RouteTypes.UnderfloorCircuits
+                Case VelmeMex.Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit
                     For Each circuit As Elements.UnderfloorCircuit In route.UnderFloorCircuits
                         If circuit Is element Then Return route.FromElement
                     Next
@@ -228,11 +228,11 @@ Partial Public Class HeatingProject
         Return Nothing
     End Function
 
-    Public Function GetRiser(document As VelmeMex.Drawings.Document) As VelmeMex.Piping.Sketches.Riser
+    Public Function GetRiser(document As VelmeMex.Drawings.Document) As VelmeMex.Piping.Sketches.Riser Implements IProjectWithPiping.GetRiser
         Return New VelmeMex.Heating.Sketches.Riser(document, Me)
     End Function
 
-    Public Function GetPipingSystemTypes() As List(Of VelmeMex.Piping.PipingSystem.Types)
+    Public Function GetPipingSystemTypes() As List(Of VelmeMex.Piping.PipingSystem.Types) Implements IProjectWithPiping.GetPipingSystemTypes
         ' A new list is built on every call, so callers may modify it without affecting one
         ' another.
         Return New List(Of VelmeMex.Piping.PipingSystem.Types) From {
@@ -245,7 +245,7 @@ Partial Public Class HeatingProject
             VelmeMex.Piping.PipingSystem.Types.Drainage}
     End Function
 
-    Public Function GetPipeTables(systemType As PipeTable.TubeType) As IEnumerable(Of PipeTable)
+    Public Function GetPipeTables(systemType As PipeTable.TubeType) As IEnumerable(Of PipeTable) Implements IProjectWithPiping.GetPipeTables
         Dim tables As Dictionary(Of PipeTable.TubeType, ExtendedList(Of PipeTable))
         Dim result As ExtendedList(Of PipeTable)
         tables = New Dictionary(Of PipeTable.TubeType, ExtendedList(Of PipeTable)) From {
@@ -258,7 +258,7 @@ Partial Public Class HeatingProject
         Return result
     End Function
 
-    Public Sub ClearAllElements()
+    Public Sub ClearAllElements() Implements IProjectWithPiping.ClearAllElements
         Building.Elements.Clear()
         Building.Rooms.Clear()
         PipeRoutes.Clear()
@@ -284,7 +284,7 @@ Partial Public Class HeatingProject
         Building.ActiveFloor.Selection.Clear()
     End Sub
 
-    Public Function TakeSnapshot() As VelmeMex.Piping.Tests.ProjectSnapshot
+    Public Function TakeSnapshot() As VelmeMex.Piping.Tests.ProjectSnapshot Implements IProjectWithPiping.TakeSnapshot
         Dim tools As New HeatingExtraTools(Me)
         ' The TreeView is never placed on a form. It exists only so the project tree can be
         ' built and read back as text.
@@ -301,7 +301,7 @@ Partial Public Class HeatingProject
 
 #Region "Products"
 
-    Public Function UnusedPipeAccessories() As List(Of PipeAccessoryTable)
+    Public Function UnusedPipeAccessories() As List(Of PipeAccessoryTable) Implements IProjectWithPiping.UnusedPipeAccessories
         Dim unused As New List(Of PipeAccessoryTable)
         For Each accessory As PipeAccessoryTable In PipeAccessories
             ' An accessory table counts as unused when it has zero usages.
@@ -315,7 +315,7 @@ Partial Public Class HeatingProject
     ''' changes are applied, and the new table is appended, so a reset table moves to the end of
     ''' its list.
     ''' </summary>
-    Public Sub AddOrResetPipeTable(pipeTable As PipeTable)
+    Public Sub AddOrResetPipeTable(pipeTable As PipeTable) Implements IProjectWithPiping.AddOrResetPipeTable
         ' The DirectCast succeeds because GetPipeTables returns the project's own list rather
         ' than a copy. Adding or removing here changes the project.
         Dim tables As ExtendedList(Of PipeTable) = DirectCast(GetPipeTables(pipeTable.Type), ExtendedList(Of PipeTable))
@@ -353,7 +353,7 @@ Partial Public Class HeatingProject
         End If
     End Sub
 
-    Public Property NationalStandard As VelmeMex.NationalStandards.NationalStandard
+    Public Property NationalStandard As VelmeMex.NationalStandards.NationalStandard Implements IProjectWithClimateData.NationalStandard
         Get
             ' Looks up the standard lazily by its stored guid. Both sides are lowercased with
             ' the invariant culture, so the comparison ignores case. If no standard matches,
@@ -377,7 +377,7 @@ Partial Public Class HeatingProject
         End Set
     End Property
 
-    Public Property Location As VelmeMex.WeatherFiles.Location
+    Public Property Location As VelmeMex.WeatherFiles.Location Implements IProjectWithClimateData.Location
         Get
             Return _Location
         End Get
@@ -387,7 +387,7 @@ Partial Public Class HeatingProject
         End Set
     End Property
 
-    Public Property MaximumUValuesSource As VelmeMex.NationalStandards.MaximumUValuesDefinedByUser.MaximumUValuesSource
+    Public Property MaximumUValuesSource As VelmeMex.NationalStandards.MaximumUValuesDefinedByUser.MaximumUValuesSource Implements IProjectWithClimateData.MaximumUValuesSource
         Get
             ' Stored as an integer. CType does not check the value, so an integer outside the
             ' enum is returned as an undefined member without raising an error.
@@ -398,7 +398,7 @@ Partial Public Class HeatingProject
         End Set
     End Property
 
-    Public ReadOnly Property MaximumUValuesDefinedByUser As VelmeMex.NationalStandards.MaximumUValuesDefinedByUser
+    Public ReadOnly Property MaximumUValuesDefinedByUser As VelmeMex.NationalStandards.MaximumUValuesDefinedByUser Implements IProjectWithClimateData.MaximumUValuesDefinedByUser
         Get
             Return _MaximumUValuesDefinedByUser
         End Get
@@ -446,11 +446,11 @@ Partial Public Class HeatingProject
         End Get
     End Property
 
-    Public Function GetNewFloor(name As String, elevation As Double) As VelmeMex.Architectural.Elements.Floor
+    Public Function GetNewFloor(name As String, elevation As Double) As VelmeMex.Architectural.Elements.Floor Implements IProjectWithBuilding.GetNewFloor
         Return New Architectural.Elements.Floor(name, elevation, Building)
     End Function
 
-    Public ReadOnly Property DomainSpecificData As Object Implements IProjectWithBuilding.DomainSpecificData
+    Public ReadOnly Property DomainSpecificData As Object Implements IProjectWithBuilding.DomainSpecificData, IProjectWithPiping.DomainSpecificData
         Get
             Return Me.HeatingSettings
         End Get

@@ -519,7 +519,7 @@ Partial Public Class HeatingProject
         End Get
     End Property
 
-    Public ReadOnly Property ProductPrices As VelmeMex.Products.Pricing.ProjectQuotation
+    Public ReadOnly Property ProductPrices As VelmeMex.Products.Pricing.ProjectQuotation Implements VelmeMex.Products.Pricing.IProjectWithQuantityEstimationAndPricing.ProductPrices
         Get
             Return _ProductPrices
         End Get
@@ -580,7 +580,7 @@ Partial Public Class HeatingProject
 #End Region
 
 #Region "Pipe Accessories"
-    Public ReadOnly Property PipeAccessories As ExtendedList(Of Piping.Products.PipeAccessoryTable)
+    Public ReadOnly Property PipeAccessories As ExtendedList(Of Piping.Products.PipeAccessoryTable) Implements IProjectWithPiping.PipeAccessories
         Get
             Return _PipeAccessories
         End Get
@@ -592,7 +592,7 @@ Partial Public Class HeatingProject
     ''' PipeAccessories, so a second call with the same library table finds it instead of adding
     ''' a duplicate. Nothing in gives Nothing out.
     ''' </summary>
-    Public Function GetSameAccessoryTable(libInstance As Piping.Products.PipeAccessoryTable) As Piping.Products.PipeAccessoryTable
+    Public Function GetSameAccessoryTable(libInstance As Piping.Products.PipeAccessoryTable) As Piping.Products.PipeAccessoryTable Implements IProjectWithPiping.GetSameAccessoryTable
         If libInstance Is Nothing Then
             Return Nothing
         Else
@@ -641,7 +641,7 @@ Partial Public Class HeatingProject
     ''' Maps a library accessory model to the matching model in the project's copy of its table.
     ''' The table is copied on demand, as in GetSameAccessoryTable.
     ''' </summary>
-    Public Function GetSameAccessoryModel(libInstance As Piping.Products.PipeAccessoryModel) As Piping.Products.PipeAccessoryModel
+    Public Function GetSameAccessoryModel(libInstance As Piping.Products.PipeAccessoryModel) As Piping.Products.PipeAccessoryModel Implements IProjectWithPiping.GetSameAccessoryModel
         If libInstance Is Nothing Then
             Return Nothing
         Else

@@ -27,7 +27,7 @@ Partial Public Class HeatingProject
     Inherits VelmeMex.Projects.Project
     Implements IProjectWithUnits, IProjectWithBuilding, IProjectWithQuantityEstimationAndPricing, IProjectWithPiping, IProjectWithProducts, IProjectWithClimateData, IProjectWithLocation, IProjectWithConstructionTypes, IProjectWithBuildingCalculations, VelmeMex.Climatisation.IProjectWithWeatherData
 
-    Public Function GetMaterialSurveyor() As Surveyor(Of VelmeMex.QuantityEstimation.Item)
+    Public Function GetMaterialSurveyor() As Surveyor(Of VelmeMex.QuantityEstimation.Item) Implements VelmeMex.Products.Pricing.IProjectWithQuantityEstimation.GetMaterialSurveyor
         Dim Surveyor As New Surveyor(Of VelmeMex.QuantityEstimation.Item)
         For Each pr In _PipeRoutes
             ' Pipe route items are added before building element items.
@@ -75,7 +75,7 @@ Partial Public Class HeatingProject
         End Get
     End Property
 
-    Public Overloads Property Units As Units Implements IProjectWithUnits.Units
+    Public Overloads Property Units As Units Implements IProjectWithUnits.Units, IProjectWithPiping.Units, IProjectWithProducts.Units, IProjectWithClimateData.Units
         Get
             Return _Units
         End Get
@@ -86,7 +86,7 @@ Partial Public Class HeatingProject
         End Set
     End Property
 
-    Public ReadOnly Property ProjectLibrariesManager As ProjectLibrariesManager Implements IProjectWithProducts.ProjectLibrariesManager
+    Public ReadOnly Property ProjectLibrariesManager As VelmeMex.Products.ProjectLibrariesManager Implements IProjectWithProducts.ProjectLibrariesManager
         Get
             Return _LibrariesManager
         End Get
@@ -123,7 +123,7 @@ Partial Public Class HeatingProject
         Return If(a.ContainsKey(category), a(category), Nothing)
     End Function
 
-    Public Overrides Function ProjectNeedsUpgrade(version As Version) As Boolean Implements IProjectWithProducts.ProjectNeedsUpgrade
+    Public Overrides Function ProjectNeedsUpgrade(version As System.Version) As Boolean
         ' Only an older version needs an upgrade; an equal or newer version returns False.
         If version < Application.Current.ProjectSchemaVersion Then
             Return True
@@ -141,7 +141,7 @@ Partial Public Class HeatingProject
         Return False
     End Function
 
-    Public Function AccessoryInUse(pipeAccessoryTable As PipeAccessoryTable) As Boolean
+    Public Function AccessoryInUse(pipeAccessoryTable As PipeAccessoryTable) As Boolean Implements IProjectWithPiping.AccessoryInUse
         ' These checks compare by reference, so a different table instance with the same content
         ' is not counted as in use.
         If RadiatorSettings.SinglePipeSystemDoubleValveFloorConnection.PipeAccessoryTable Is pipeAccessoryTable Then Return True
@@ -173,13 +173,13 @@ Partial Public Class HeatingProject
 #Region "National Standards"
 
 
-    Public Function GetUmax(conType As VelmeMex.Architectural.Elements.ConstructionType) As Double
+    Public Function GetUmax(conType As VelmeMex.Architectural.Elements.ConstructionType) As Double Implements IProjectWithConstructionTypes.GetUmax
         ' -1 signals that no climate zone is set, so callers must check for a negative value
         ' before comparing it with a U value.
         Return If(ClimateZone Is Nothing, -1, ClimateZone.GetConstructionTypeUMax(conType.UmaxCategory, Me))
     End Function
 
-    Public Function GetUmax(openType As VelmeMex.Architectural.Elements.OpeningType) As Double
+    Public Function GetUmax(openType As VelmeMex.Architectural.Elements.OpeningType) As Double Implements IProjectWithConstructionTypes.GetUmax
         Return If(ClimateZone Is Nothing, -1, ClimateZone.GetOpeningTypeUMax(openType.UmaxCategory, Me))
     End Function
 
@@ -310,7 +310,7 @@ Partial Public Class HeatingProject
 
 #Region "Cooling"
 
-    Public Sub RecalculatePipeNetwork()
+    Public Sub RecalculatePipeNetwork() Implements IProjectWithPiping.RecalculatePipeNetwork
         ' The heat load is calculated before the cooling load.
         CalculateHeatLoad()
         CalculateCoolingLoad()

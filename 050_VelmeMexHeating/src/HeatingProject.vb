@@ -102,7 +102,7 @@ Partial Class HeatingProject
     Me.SetCurrentDates()
   End Sub
 
-  Public Sub ConstructHydronicTree()
+  Public Sub ConstructHydronicTree() Implements IProjectWithPiping.ConstructHydronicTree
     Me.HydronicTree.Construct(False)
   End Sub
 

@@ -202,9 +202,9 @@ Namespace Reporting
 				.AddCell(_Strings.LocalizedString("MotorPower"), Nothing, Nothing, -1, Style.VerticalAlignments.Center, 2)
 				.AddCell(_Strings.LocalizedString("ElectricData"), Nothing, Nothing, -1, Style.VerticalAlignments.Center, 3)
 				.AddCell(_Strings.LocalizedString("Miscellaneous"), Nothing, Nothing, -1, Style.VerticalAlignments.Center, 2)
-				.AddCells({_Strings.LocalizedString("RatedPower"), _Strings.LocalizedString("RatedPower"), _Strings.LocalizedString("FullLoadAmperes"), _Strings.LocalizedString("ProtectionDevice"), _Strings.LocalizedString("cosf"), _Strings.LocalizedString("Efficiency"), _Strings.LocalizedString("MinCableCrossSection")}, Nothing, Nothing, -1, Style.VerticalAlignments.Center)
-				.AddCells({"Pn", "Pn", "FLA", "In", "συνφ", "η", "S"}, Nothing, Nothing, -1, Style.VerticalAlignments.Center)
-				.AddCells({"[kW]", "[hp]", "[A]", "[A]", "", "", "[mm2]"}, Nothing, Nothing, -1, Style.VerticalAlignments.Center)
+				.AddCells({_Strings.LocalizedString("RatedPower"), _Strings.LocalizedString("RatedPower"), _Strings.LocalizedString("FullLoadAmperes"), _Strings.LocalizedString("ProtectionDevice"), _Strings.LocalizedString("cosf"), _Strings.LocalizedString("Efficiency"), _Strings.LocalizedString("MinCableCrossSection")}, Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
+				.AddCells({"Pn", "Pn", "FLA", "In", "συνφ", "η", "S"}, Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
+				.AddCells({"[kW]", "[hp]", "[A]", "[A]", "", "", "[mm2]"}, Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
 
 				.Cell_ActiveStyle = _Doc.GetStyle("Small")
 				' The body rows are added without the header background.
@@ -214,18 +214,18 @@ Namespace Reporting
 					' Numbering is 1-based from the model's position in Family.Models; IndexOf
 					' returns the first match, so a model listed twice shows the first number both
 					' times.
-					.AddCell((Family.Models.IndexOf(Model) + 1).ToString, Nothing, Nothing, -1, Style.VerticalAlignments.Center)
+					.AddCell((Family.Models.IndexOf(Model) + 1).ToString, Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
 					.AddCell(Model.Name, Nothing, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Center)
 					.AddCell(Model.CatalogueNo, Nothing, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Center)
-					.AddCell(Model.KW.ToString("N2"), Nothing, Nothing, -1, Style.VerticalAlignments.Center)
-					.AddCell(Model.hp.ToString("N2"), Nothing, Nothing, -1, Style.VerticalAlignments.Center)
-					.AddCell(Model.FLA.ToString("N1"), Nothing, Nothing, -1, Style.VerticalAlignments.Center)
-					.AddCell(Model.I_n.ToString("N2"), Nothing, Nothing, -1, Style.VerticalAlignments.Center)
-					.AddCell(Model.CosF.ToString("N2"), Nothing, Nothing, -1, Style.VerticalAlignments.Center)
+					.AddCell(Model.KW.ToString("N2"), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
+					.AddCell(Model.hp.ToString("N2"), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
+					.AddCell(Model.FLA.ToString("N1"), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
+					.AddCell(Model.I_n.ToString("N2"), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
+					.AddCell(Model.CosF.ToString("N2"), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
 					' A zero efficiency prints as an empty cell instead of 0.00.
-					.AddCell(IIf(Model.efficiency = 0, "", Model.efficiency.ToString("N2")), Nothing, Nothing, -1, Style.VerticalAlignments.Center)
+					.AddCell(IIf(Model.efficiency = 0, "", Model.efficiency.ToString("N2")), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
 					' A zero cross-section prints as an empty cell instead of 0.0.
-					.AddCell(IIf(Model.Mm2 = 0, "", Model.Mm2.ToString("N1")), Nothing, Nothing, -1, Style.VerticalAlignments.Center)
+					.AddCell(IIf(Model.Mm2 = 0, "", Model.Mm2.ToString("N1")), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center)
 				Next
 			End With
 

@@ -181,8 +181,8 @@ Public Class LuminairesList : Inherits Section : Implements IDeferredProduction
                 ' IndexOf returns the first match, so a model listed twice shows the same number
                 ' on both rows. Each lookup also scans the whole list.
                 .AddCell((Family.Models.IndexOf(M) + 1).ToString)
-                .AddCell(M.Name, horizontalAlignment:=Style.HorizontalAlignments.Left)
-                .AddCell(M.CatalogueNo, horizontalAlignment:=Style.HorizontalAlignments.Left)
+                .AddCell(M.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
+                .AddCell(M.CatalogueNo, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
                 ' N0 rounds to whole numbers with the current culture's grouping, so 1234.4 lm
                 ' shows as 1,234 under en-US. Weight keeps two decimals, so 1.5 kg shows as 1.50.
                 .AddCells(

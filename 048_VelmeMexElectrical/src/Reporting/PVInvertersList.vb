@@ -84,45 +84,45 @@ Public Class PVInvertersList
             .Cell_ActiveBackColor = Nothing
 
 
-            .AddCell(_Strings.LocalizedString("Manufacturer"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.ManufacturerName, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("Manufacturer"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.ManufacturerName, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("Series"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.CategoryName, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("Series"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.CategoryName, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("Family"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.Name, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("Family"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.Name, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("MaxDCVoltage"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("MaxDCVoltage"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
             ' N0 drops the decimals and groups thousands by the current culture. For example, 1100
             ' becomes "1,100 V" under en-US.
-            .AddCell(Family.MaxDCVoltage.ToString("N0") & " V", Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(Family.MaxDCVoltage.ToString("N0") & " V", Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("ACVoltageRange"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.ACVoltageRange, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("ACVoltageRange"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.ACVoltageRange, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("Phases"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.Phases.ToString, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("Phases"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.Phases.ToString, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("Topology"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.Topology.ToString, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("Topology"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.Topology.ToString, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("ACRatedFrequencyAndVoltage"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.ACRatedFrequencyAndVoltage.ToString, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("ACRatedFrequencyAndVoltage"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.ACRatedFrequencyAndVoltage.ToString, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("DegreeOfProtection"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.DegreeOfProtection.ToString, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("DegreeOfProtection"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.DegreeOfProtection.ToString, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("ClimaticCategory"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.ClimaticCategory.ToString, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("ClimaticCategory"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.ClimaticCategory.ToString, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
 
-            .AddCell(_Strings.LocalizedString("Notes"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-            .AddCell(Family.Notes, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("Notes"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+            .AddCell(Family.Notes, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
             ' The link row appears only when the family has at least one model. It takes the data
             ' sheet of the first model.
             If Family.Models.Count > 0 Then
-                .AddCell("Link", Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
-                .AddCell(Family.Models(0).ProductDataSheet, Nothing, Nothing, AlignV:=Style.VerticalAlignments.Center)
+                .AddCell("Link", Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
+                .AddCell(Family.Models(0).ProductDataSheet, Nothing, Nothing, aVerticalAlignment:=Style.VerticalAlignments.Center)
             End If
         End With
         Return Tbl
@@ -135,7 +135,7 @@ Public Class PVInvertersList
             .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Left
             .Cell_ActiveBackColor = Documents.Document.ReportTableHeaderColor
-            .AddCell(_Strings.LocalizedString("IndicativePhoto"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("IndicativePhoto"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
             ' The photo is scaled to half the usable page width.
             .AddCell(New Table.Cell(New Documents.Image(Family.ImageBitmap, PageNetWidth * 0.5, True, Documents.Style.HorizontalAlignments.Center),
                                     Nothing, Documents.Style.HorizontalAlignments.Left, Documents.Style.VerticalAlignments.Top))
@@ -149,7 +149,7 @@ Public Class PVInvertersList
             .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Left
             .Cell_ActiveBackColor = Documents.Document.ReportTableHeaderColor
-            .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Document.ReportTableHeaderColor, AlignV:=Style.VerticalAlignments.Center)
+            .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Document.ReportTableHeaderColor, aVerticalAlignment:=Style.VerticalAlignments.Center)
             .AddCell(New Table.Cell(New Documents.Image(Family.DimensionDrawingBitmap, PageNetWidth * 0.5, True, Documents.Style.HorizontalAlignments.Center),
                                     Nothing, Documents.Style.HorizontalAlignments.Left, Documents.Style.VerticalAlignments.Top))
         End With
@@ -168,12 +168,12 @@ Public Class PVInvertersList
             .Cell_ActiveBackColor = Documents.Document.ReportTableHeaderColor
             ' The title row spans all 12 columns and uses a larger header style than the column
             ' captions.
-            .AddCell(_Strings.LocalizedString("Models"), _Doc.GetStyle("HeaderExtraSmall"), ColSpan:=12)
-            .AddCell(_Strings.LocalizedString("No"), ColSpan:=1, RowSpan:=4)
-            .AddCell(_Strings.LocalizedString("Model"), ColSpan:=1, RowSpan:=4)
-            .AddCell(_Strings.LocalizedString("CatalogueNo"), ColSpan:=1, RowSpan:=4)
-            .AddCell(_Strings.LocalizedString("DCInput"), ColSpan:=5, RowSpan:=1)
-            .AddCell(_Strings.LocalizedString("Dimensions"), ColSpan:=4, RowSpan:=1)
+            .AddCell(_Strings.LocalizedString("Models"), _Doc.GetStyle("HeaderExtraSmall"), colspan:=12)
+            .AddCell(_Strings.LocalizedString("No"), colspan:=1, rowspan:=4)
+            .AddCell(_Strings.LocalizedString("Model"), colspan:=1, rowspan:=4)
+            .AddCell(_Strings.LocalizedString("CatalogueNo"), colspan:=1, rowspan:=4)
+            .AddCell(_Strings.LocalizedString("DCInput"), colspan:=5, rowspan:=1)
+            .AddCell(_Strings.LocalizedString("Dimensions"), colspan:=4, rowspan:=1)
             .AddCells({_Strings.LocalizedString("RatedDCPower"),
                        _Strings.LocalizedString("NumberMPPT"),
                        _Strings.LocalizedString("NumberDCPairs"),
@@ -193,8 +193,8 @@ Public Class PVInvertersList
             For Each Model As PVInverterModel In Family.Models
                 ' The row number is the model's position in Family.Models, starting from 1.
                 .AddCell((Family.Models.IndexOf(Model) + 1).ToString)
-                .AddCell(Model.Name, HorizontalAlignment:=Style.HorizontalAlignments.Center)
-                .AddCell(Model.CatalogueNo, HorizontalAlignment:=Style.HorizontalAlignments.Center)
+                .AddCell(Model.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Center)
+                .AddCell(Model.CatalogueNo, aHorizontalAlignment:=Style.HorizontalAlignments.Center)
                 ' Rated DC power is shown with one decimal. For example, 5 becomes "5.0".
                 .AddCell(String.Format("{0:N1}", Model.P_dcr))
                 .AddCell(String.Format("{0:N0}", Model.NumberOfMPPTs))
@@ -221,11 +221,11 @@ Public Class PVInvertersList
             .Cell_ActiveStyle = _Doc.GetStyle("Small")
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Left
             .Cell_ActiveBackColor = Documents.Document.ReportTableHeaderColor
-            .AddCell(_Strings.LocalizedString("Models"), _Doc.GetStyle("HeaderExtraSmall"), ColSpan:=12)
-            .AddCell(_Strings.LocalizedString("No"), ColSpan:=1, RowSpan:=4)
-            .AddCell(_Strings.LocalizedString("Model"), ColSpan:=1, RowSpan:=4)
-            .AddCell(_Strings.LocalizedString("CatalogueNo"), ColSpan:=1, RowSpan:=4)
-            .AddCell(_Strings.LocalizedString("ACOutput"), ColSpan:=9, RowSpan:=1)
+            .AddCell(_Strings.LocalizedString("Models"), _Doc.GetStyle("HeaderExtraSmall"), colspan:=12)
+            .AddCell(_Strings.LocalizedString("No"), colspan:=1, rowspan:=4)
+            .AddCell(_Strings.LocalizedString("Model"), colspan:=1, rowspan:=4)
+            .AddCell(_Strings.LocalizedString("CatalogueNo"), colspan:=1, rowspan:=4)
+            .AddCell(_Strings.LocalizedString("ACOutput"), colspan:=9, rowspan:=1)
             .AddCells({_Strings.LocalizedString("RatedACPower"),
                        _Strings.LocalizedString("MaxACKVA"),
                        _Strings.LocalizedString("MaxCurrentAC"),
@@ -241,8 +241,8 @@ Public Class PVInvertersList
             .Cell_ActiveBackColor = Nothing
             For Each Model As PVInverterModel In Family.Models
                 .AddCell((Family.Models.IndexOf(Model) + 1).ToString)
-                .AddCell(Model.Name, HorizontalAlignment:=Style.HorizontalAlignments.Center)
-                .AddCell(Model.CatalogueNo, HorizontalAlignment:=Style.HorizontalAlignments.Center)
+                .AddCell(Model.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Center)
+                .AddCell(Model.CatalogueNo, aHorizontalAlignment:=Style.HorizontalAlignments.Center)
                 ' The nine values must stay in the same order as the nine caption, symbol and unit
                 ' cells above.
                 .AddCells({String.Format("{0:N1}", Model.P_acr), String.Format("{0:N1}", Model.Smax), String.Format("{0:N1}", Model.I_AC_max), String.Format("{0:N0}", Model.V_acr),

@@ -54,7 +54,7 @@ Public Class TransformersList
         ' InvalidCastException here.
         For Each Family As TransformerTable In _Families
 
-            Content.Add(New Bookmark(Family.FullName, _Doc.GetStyle(Style.StyleType.Title1)))
+            Content.Add(New Bookmark(Family.FullName, _Doc.GetStyle(Style.StyleType.Bookmark)))
 
             Content.Add(GetHeaderTable(Family))
             content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))
@@ -128,7 +128,7 @@ Public Class TransformersList
             .AddCell(_Strings.LocalizedString("IndicativePhoto"), backcolor:=Document.ReportTableHeaderColor)
             ' The image is scaled to half the printable width.
             .AddCell(New Table.Cell(New Image(family.ImageBitmap, PageNetWidth * 0.5),
-                                    alignment:=Style.HorizontalAlignments.Center, valignment:=Style.VerticalAlignments.Center, growonx:=1, growony:=1))
+                                    aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.Center, nColumnSpan:=1, nRowSpan:=1))
         End With
         Return Result
     End Function
@@ -142,7 +142,7 @@ Public Class TransformersList
             .Cell_ActiveBackColor = Document.ReportTableHeaderColor
             .AddCell(_Strings.LocalizedString("DimensionDrawing"), backcolor:=Document.ReportTableHeaderColor)
             .AddCell(New Table.Cell(New Image(family.DimensionDrawingBitmap, PageNetWidth * 0.5),
-                                    alignment:=Style.HorizontalAlignments.Center, valignment:=Style.VerticalAlignments.Center, growonx:=1, growony:=1))
+                                    aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.Center, nColumnSpan:=1, nRowSpan:=1))
         End With
         Return Result
     End Function
@@ -180,8 +180,8 @@ Public Class TransformersList
             For Each Model As TransformerModel In Family.Models
                 ' The row number is 1-based.
                 .AddCell((Family.Models.IndexOf(Model) + 1).ToString())
-                .AddCell(Model.Name, alignment:=Style.HorizontalAlignments.Left)
-                .AddCell(Model.CatalogueNo, alignment:=Style.HorizontalAlignments.Left)
+                .AddCell(Model.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
+                .AddCell(Model.CatalogueNo, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
                 ' These nine values must stay in the same order as the symbol and unit rows. Only
                 ' UZ keeps one decimal, and the rest are rounded to integers.
                 .AddCells({

@@ -97,19 +97,19 @@ Namespace Reports
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 ' The title spans all eight columns. The three group headings below span 3, 3 and
                 ' 2 columns, which also adds up to eight.
-                .AddCell("<b>" & _Strings.LocalizedString("TableATitle") & "</b>", _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 8)
-                .AddCell(_Strings.LocalizedString("LoadGroups"), _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 3)
-                .AddCell(_Strings.LocalizedString("InstalledPowerTitle"), _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 3)
-                .AddCell(_Strings.LocalizedString("PeakDemandTitle"), _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 2)
+                .AddCell("<b>" & _Strings.LocalizedString("TableATitle") & "</b>", _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 8)
+                .AddCell(_Strings.LocalizedString("LoadGroups"), _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 3)
+                .AddCell(_Strings.LocalizedString("InstalledPowerTitle"), _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 3)
+                .AddCell(_Strings.LocalizedString("PeakDemandTitle"), _Doc.GetStyle("Medium"), , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 2)
                 ' These three cells each span one column and three rows. They fill the first three
                 ' columns of the next three header rows, so each of the following AddCells calls
                 ' supplies only the five remaining columns.
-                .AddCell(_Strings.LocalizedString("No"), Nothing, , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 1, 3)
-                .AddCell(_Strings.LocalizedString("LoadType"), Nothing, , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 1, 3)
-                .AddCell(_Strings.LocalizedString("NoOfLoads"), Nothing, , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 1, 3)
-                .AddCells({_Strings.LocalizedString("InstalledPower"), _Strings.LocalizedString("MeanCosf"), _Strings.LocalizedString("Simultaneity"), _Strings.LocalizedString("AbsorbedPowerP"), _Strings.LocalizedString("AbsorbedPowerS")}, , , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 1, 1)
-                .AddCells({"(Pinst)", "", "(g)", "(P)", "(S)"}, , , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 1, 1)
-                .AddCells({"[kW]", "", "", "[kW]", "[kVA]"}, , , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 1, 1)
+                .AddCell(_Strings.LocalizedString("No"), Nothing, , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 3)
+                .AddCell(_Strings.LocalizedString("LoadType"), Nothing, , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 3)
+                .AddCell(_Strings.LocalizedString("NoOfLoads"), Nothing, , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 3)
+                .AddCells({_Strings.LocalizedString("InstalledPower"), _Strings.LocalizedString("MeanCosf"), _Strings.LocalizedString("Simultaneity"), _Strings.LocalizedString("AbsorbedPowerP"), _Strings.LocalizedString("AbsorbedPowerS")}, , , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 1)
+                .AddCells({"(Pinst)", "", "(g)", "(P)", "(S)"}, , , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 1)
+                .AddCells({"[kW]", "", "", "[kW]", "[kVA]"}, , , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 1)
                 ' Resets the header styling so that the data rows have no background and their
                 ' numbers are right-aligned.
                 .Cell_ActiveBackColor = Color.Empty
@@ -146,7 +146,7 @@ Namespace Reports
             A_Total_Table.AddCells({"", "", String.Format("{0}", Avalues), _
                                     String.Format("{0:N2}", TInstalledPower), "", "", _
                                     String.Format("{0:N2}", TSAbsorbedPower), _
-                                    String.Format("{0:N2}", TSAbsorbedKVA)}, , , Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 1, 1)
+                                    String.Format("{0:N2}", TSAbsorbedKVA)}, , , Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 1)
             Return A_Total_Table
         End Function
 
@@ -182,11 +182,11 @@ Namespace Reports
 
                 .Cell_ActiveBackColor = Color.Empty
 
-                .AddCell("<b>" & _Strings.LocalizedString("TableBTitle") & "</b>", _Doc.GetStyle("Medium"), Document.ReportTableHeaderColor, Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 4)
+                .AddCell("<b>" & _Strings.LocalizedString("TableBTitle") & "</b>", _Doc.GetStyle("Medium"), Document.ReportTableHeaderColor, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 4)
                 ' Each generator gets a heading row and four data rows. With no generators, only
                 ' the table title is shown.
                 For Each DG As Generator In _Project.EmergencyPowerSources
-                    Cable_Data.AddCell("<b>" & DG.ShortName & "</b>", _Doc.GetStyle("Medium"), Document.ReportTableHeaderColor, Style.HorizontalAlignments.NotSpecified, Style.VerticalAlignments.Center, 4)
+                    Cable_Data.AddCell("<b>" & DG.ShortName & "</b>", _Doc.GetStyle("Medium"), Document.ReportTableHeaderColor, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 4)
 
                     AddFourColumnRow(Cable_Data, _Strings.LocalizedString("NominalPower"), _
                                      "<b>" & "Sn" & "</b>", _

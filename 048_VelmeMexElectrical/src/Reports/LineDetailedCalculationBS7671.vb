@@ -168,7 +168,7 @@ Namespace Reports
 
                 With oTable
 
-                    oTable.AddCell(kvp.Key, Style:=_doc.GetStyle("HeaderLarge"), BackColor:=Document.ParentCellColor, ColumnSpan:=4)
+                    oTable.AddCell(kvp.Key, Style:=_doc.GetStyle("HeaderLarge"), BackColor:=Document.ParentCellColor, colspan:=4)
 
 
                     For Each i As Quaduple(Of String, String, String, String) In kvp.Value
@@ -188,7 +188,7 @@ Namespace Reports
                                 ' the next i.D - 1 rows must be RowSpanTail rows that add only
                                 ' their column A cell. For example, four description lines give
                                 ' RowSpan 4 and three tail rows.
-                                Dim cell As New Table.Cell(oImage, VerticalAlignment:=Style.VerticalAlignments.Middle, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=3, RowSpan:=CInt(i.D))
+                                Dim cell As New Table.Cell(oImage, aVerticalAlignment:=Style.VerticalAlignments.Middle, aHorizontalAlignment:=Style.HorizontalAlignments.Center, nColumnSpan:=3, nRowSpan:=CInt(i.D))
                                 oTable.AddCell(cell)
 
 
@@ -198,19 +198,19 @@ Namespace Reports
 
 
                             Case i.B Is Nothing AndAlso i.C Is Nothing AndAlso i.D Is Nothing
-                                .AddCell(i.A, ColumnSpan:=4)
+                                .AddCell(i.A, colspan:=4)
 
                             Case i.B Is Nothing AndAlso i.D Is Nothing AndAlso i.C IsNot Nothing
                                 .AddCell(i.A)
-                                .AddCell(i.C, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=3)
+                                .AddCell(i.C, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=3)
 
                             Case i.B Is Nothing AndAlso i.C Is Nothing AndAlso i.D IsNot Nothing
                                 .AddCell(i.A)
-                                .AddCell(i.D, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=3)
+                                .AddCell(i.D, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=3)
 
                             Case i.C Is Nothing AndAlso i.D Is Nothing AndAlso i.B IsNot Nothing
                                 .AddCell(i.A)
-                                .AddCell(i.B, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=3)
+                                .AddCell(i.B, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=3)
 
                             Case i.B Is Nothing AndAlso i.D IsNot Nothing AndAlso i.C IsNot Nothing
                                 .AddCell(i.A)
@@ -221,17 +221,17 @@ Namespace Reports
 
                             Case i.C Is Nothing AndAlso i.B IsNot Nothing AndAlso i.D IsNot Nothing
                                 .AddCell(i.A)
-                                .AddCell(i.B, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=1)
-                                .AddCell(i.D, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=2)
+                                .AddCell(i.B, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=1)
+                                .AddCell(i.D, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=2)
 
                             Case i.D Is Nothing AndAlso i.C IsNot Nothing AndAlso i.B IsNot Nothing
                                 .AddCell(i.A)
-                                .AddCell(i.B, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=1)
-                                .AddCell(i.C, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=2)
+                                .AddCell(i.B, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=1)
+                                .AddCell(i.C, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=2)
 
                             Case Else
                                 .AddCell(i.A)
-                                .AddCell(i.B, HorizontalAlignment:=Style.HorizontalAlignments.Center, ColumnSpan:=1)
+                                .AddCell(i.B, aHorizontalAlignment:=Style.HorizontalAlignments.Center, colspan:=1)
                                 .AddCell(i.C, , , Style.HorizontalAlignments.Right, , 1, 1, 0.02F, 0.02F, 0.02F, 0F)
                                 .AddCell(i.D, , , Style.HorizontalAlignments.Left, , 1, 1, 0.02F, 0.02F, 0F, 0.02F)
                         End Select

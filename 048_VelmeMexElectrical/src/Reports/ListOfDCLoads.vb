@@ -60,7 +60,7 @@ Namespace Reports
         RaiseEvent FillStatusChanged($"{_strings.LocalizedString("Panel")}: {pin.ShortName} ({pos}/{count})",
                                      count, pos)
 
-        Content.Add(New Bookmark($"{pin.ShortName} , {Title}", _doc.GetStyle(Style.StyleType.HeaderMedium)))
+        Content.Add(New Bookmark($"{pin.ShortName} , {Title}", _doc.GetStyle(Style.StyleType.Bookmark)))
         Content.Add(GetHeaderTable())
         Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
         Content.Add(GetBody1Table(pin))
@@ -133,10 +133,10 @@ Namespace Reports
         .AddCell(_strings.LocalizedString("Length"), Nothing,
                                      , , , 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F)
         .AddCell(_strings.LocalizedString("VoltageDrop"), Nothing,
-                                       ColumnSpan:=2, RowSpan:=1,
-                                       BorderThicknessTop:=0.02F, BorderThicknessBottom:=0.02F,
-                                       BorderThicknessLeft:=0.02F, BorderThicknessRight:=0.02F,
-                                       MarginTop:=0.05F, MarginBottom:=0.05F, MarginLeft:=0.05F, MarginRight:=0.05F)
+                                       colspan:=2, rowspan:=1,
+                                       nBorderTop:=0.02F, nBorderBottom:=0.02F,
+                                       nBorderLeft:=0.02F, nBorderRight:=0.02F,
+                                       nPaddingTop:=0.05F, nPaddingBottom:=0.05F, nPaddingLeft:=0.05F, nPaddingRight:=0.05F)
 
         ' Symbol row and unit row: each has one entry per column (11), with blanks under the cells
         ' that already span two rows.

@@ -90,7 +90,7 @@ Public Class ListOfLoadsAlt : Inherits Section
                     p.ShortName, pinakasNo.ToString, pinakesCount.ToString), _
                         pinakesCount, pinakasNo)
             Content.Add(New Bookmark(String.Format("{0} , {1}", p.ShortName, Title), _
-                _doc.GetStyle(Style.StyleType.ListItem)))
+                _doc.GetStyle(Style.StyleType.Bookmark)))
 
             ' The project header repeats for each panel, because every panel except the last ends
             ' with a page break.
@@ -121,118 +121,118 @@ Public Class ListOfLoadsAlt : Inherits Section
             .Cell_ActiveStyle = _doc.GetStyle("SmallLabel")
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.center
             .AddCell(_strings.LocalizedString("DistributionSwitchboardData"), _doc.GetStyle("HeaderLarge"), _
-                Document.ParentCellColor, ColumnSpan:=4, TopBorderWidth:=0.02, _
-                LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ParentCellColor, colspan:=4, nBorderTop:=0.02, _
+                nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("Code"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(p.ShortName, _doc.GetStyle("Small"), , TopBorderWidth:=0.02, _
-                LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(p.ShortName, _doc.GetStyle("Small"), , nBorderTop:=0.02, _
+                nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             .AddCell(_strings.LocalizedString("Name"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(p.Name, _doc.GetStyle("Small"), , TopBorderWidth:=0.02, _
-                LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(p.Name, _doc.GetStyle("Small"), , nBorderTop:=0.02, _
+                nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("Type"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(p.Type, _doc.GetStyle("Small"), , TopBorderWidth:=0.02, _
-                LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(p.Type, _doc.GetStyle("Small"), , nBorderTop:=0.02, _
+                nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             ' This caption is a literal, not taken from _strings, so it prints in English whatever
             ' the language.
             .AddCell("Compact switch size", _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell("-", _doc.GetStyle("Small"), , TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell("-", _doc.GetStyle("Small"), , nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("OperationVoltage"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(p.WorkingVoltage, _doc.GetStyle("Small"), , TopBorderWidth:=0.02, _
-                LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(p.WorkingVoltage, _doc.GetStyle("Small"), , nBorderTop:=0.02, _
+                nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("SupplySwitchboard"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             ' ParentNode must be set. Reading ShortName from Nothing throws a
             ' NullReferenceException.
-            .AddCell(p.ParentNode.ShortName, _doc.GetStyle("Small"), , TopBorderWidth:=0.02, _
-                LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCell(p.ParentNode.ShortName, _doc.GetStyle("Small"), , nBorderTop:=0.02, _
+                nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("InstalledPower"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             ' The same kWInstalled prints with one decimal here and with two in the absorbed-power
             ' table.
             .AddCell(String.Format("{0:N1} kW", p.kWInstalled), _
-                _doc.GetStyle("Small"), , TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                _doc.GetStyle("Small"), , nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("AbsorbedPower"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             .AddCell(String.Format("{0:N1} kW", p.kWFinalAbsorbed), _doc.GetStyle("Small"), , _
-                TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, _
-                BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, _
-                LeftPadding:=0.05, RightPadding:=0.05)
+                nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, _
+                nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, _
+                nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             ' This caption is a literal, not taken from _strings, so it prints in English whatever
             ' the language.
             .AddCell("Short circuit current", _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             .AddCell(String.Format("{0} kA", p.Ik.ToString("N2")), _doc.GetStyle("Small"), , _
-                TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, _
-                BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, _
-                LeftPadding:=0.05, RightPadding:=0.05)
+                nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, _
+                nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, _
+                nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("Current"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             ' IncomerCable must be set for the current, cable and length cells below.
             .AddCell(String.Format("{0:N2} A", p.IncomerCable.Ib), _doc.GetStyle("Small"), , _
-                TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, _
-                BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, _
-                LeftPadding:=0.05, RightPadding:=0.05)
+                nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, _
+                nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, _
+                nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("SupplyCable"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(p.IncomerCable.Form, _doc.GetStyle("Small"), , TopBorderWidth:=0.02, _
-                LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(p.IncomerCable.Form, _doc.GetStyle("Small"), , nBorderTop:=0.02, _
+                nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .AddCell(_strings.LocalizedString("Length"), _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             .AddCell(String.Format("{0:N2} m", p.IncomerCable.Length), _doc.GetStyle("Small"), , _
-                TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, _
-                BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, _
-                LeftPadding:=0.05, RightPadding:=0.05)
+                nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, _
+                nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, _
+                nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             ' The panel-data table is kept on one page and not split.
             .KeepTogether = True
@@ -292,16 +292,16 @@ Public Class ListOfLoadsAlt : Inherits Section
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
             .Cell_ActiveBackColor = Document.ReportTableHeaderColor
             .AddCell(_strings.LocalizedString("DistributionSwitchboardLoads"), _doc.GetStyle("HeaderLarge"), _
-                Document.ParentCellColor, Style.HorizontalAlignments.center, ColumnSpan:=.ColumnWidths.Count, _
-                TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ParentCellColor, Style.HorizontalAlignments.center, colspan:=.ColumnWidths.Count, _
+                nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             'Columns captions: 
             .AddCells((From col As CircuitColumn In cols _
                        Select col.Caption).ToArray(), _
-                      TopBorderWidth:=0.02, _
-                        LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                        TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                      nBorderTop:=0.02, _
+                        nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                        nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             ' The back colour is reset so circuit rows do not inherit the header colour.
             .Cell_ActiveBackColor = Nothing
 
@@ -310,8 +310,8 @@ Public Class ListOfLoadsAlt : Inherits Section
                 ' Each circuit row is built by calling every column's ValueGetter in list order.
                 .AddCells((From col As CircuitColumn In cols _
                            Select col.ValueGetter(c)).ToArray(), _
-                          TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, _
-                            TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                          nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, _
+                            nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             Next
 
             .KeepTogether = True
@@ -325,33 +325,33 @@ Public Class ListOfLoadsAlt : Inherits Section
         With GetAbsorbedPowerTable
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
             .Cell_ActiveStyle = _doc.GetStyle("SmallLabel")
-            .AddCell(_strings.LocalizedString("CalculationOfAbsorbedPower"), _doc.GetStyle("HeaderLarge"), Document.ParentCellColor, Style.HorizontalAlignments.center, ColumnSpan:=7, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCell(_strings.LocalizedString("CalculationOfAbsorbedPower"), _doc.GetStyle("HeaderLarge"), Document.ParentCellColor, Style.HorizontalAlignments.center, colspan:=7, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             'Columns headers: 
             .AddCells(New String() {_strings.LocalizedString("LoadType"), _strings.LocalizedString("NumberOfLines"), _strings.LocalizedString("InstalledPower"), "", _strings.LocalizedString("SimultaneityF"), "", _strings.LocalizedString("AbsorbedPower")}, _doc.GetStyle("SmallLabel"), _
-                Document.ReportTableHeaderColor, Style.HorizontalAlignments.Right, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ReportTableHeaderColor, Style.HorizontalAlignments.Right, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             ' The units row lines up under the installed and absorbed columns only.
             .AddCells(New String() {"", "", "(kW)", "", "", "", "(kW)"}, _doc.GetStyle("SmallLabel"), _
-            Document.ReportTableHeaderColor, Style.HorizontalAlignments.Right, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            Document.ReportTableHeaderColor, Style.HorizontalAlignments.Right, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             'AbsorbedPowers lines: 
             .Cell_ActiveStyle = _doc.GetStyle("Small")
             ' Each row reads count, installed kW x factor = absorbed kW, for example 2.00 x 0.80 =
             ' 1.60. The absorbed value comes from the panel and is not computed here, so the
             ' rounded operands may not multiply exactly to the printed result.
-            .AddCells(New String() {_strings.LocalizedString("Lighting"), String.Format("{0}", p.NoOfLights), String.Format("{0:N2}", p.kWOfLights), "x", String.Format("{0:N2}", p.Simultaneity1), "=", String.Format("{0:N2}", p.kWOfLightsAbsorbed)}, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCells(New String() {_strings.LocalizedString("Sockets"), String.Format("{0}", p.NoOfSockets), String.Format("{0:N2}", p.kWOfSockets), "x", String.Format("{0:N2}", p.Simultaneity2), "=", String.Format("{0:N2}", p.kWOfSocketsAbsorbed)}, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCells(New String() {_strings.LocalizedString("Lighting"), String.Format("{0}", p.NoOfLights), String.Format("{0:N2}", p.kWOfLights), "x", String.Format("{0:N2}", p.Simultaneity1), "=", String.Format("{0:N2}", p.kWOfLightsAbsorbed)}, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCells(New String() {_strings.LocalizedString("Sockets"), String.Format("{0}", p.NoOfSockets), String.Format("{0:N2}", p.kWOfSockets), "x", String.Format("{0:N2}", p.Simultaneity2), "=", String.Format("{0:N2}", p.kWOfSocketsAbsorbed)}, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             ' The simultaneity factors are not in row order: sub-switchboards use Simultaneity4
             ' and motors use Simultaneity3.
-            .AddCells(New String() {_strings.LocalizedString("SubSwitchboards"), String.Format("{0}", p.NoOfSubpanels), String.Format("{0:N2}", p.kWOfSubpanels), "x", String.Format("{0:N2}", p.Simultaneity4), "=", String.Format("{0:N2}", p.kWOfSubpanelsAbsorbed)}, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCells(New String() {_strings.LocalizedString("Motors"), String.Format("{0}", p.NoOfMotors), String.Format("{0:N2}", p.kWOfMotors), "x", String.Format("{0:N2}", p.Simultaneity3), "=", String.Format("{0:N2}", p.kWOfMotorsAbsorbed)}, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCells(New String() {_strings.LocalizedString("SubSwitchboards"), String.Format("{0}", p.NoOfSubpanels), String.Format("{0:N2}", p.kWOfSubpanels), "x", String.Format("{0:N2}", p.Simultaneity4), "=", String.Format("{0:N2}", p.kWOfSubpanelsAbsorbed)}, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCells(New String() {_strings.LocalizedString("Motors"), String.Format("{0}", p.NoOfMotors), String.Format("{0:N2}", p.kWOfMotors), "x", String.Format("{0:N2}", p.Simultaneity3), "=", String.Format("{0:N2}", p.kWOfMotorsAbsorbed)}, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             ' The spans 2 + 1 + 3 + 1 must add up to the table's seven columns. The totals are
             ' read from the panel rather than summed from the rows above.
-            .AddCell(_strings.LocalizedString("Summaries"), ColumnSpan:=2, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(String.Format("{0:N2}", p.kWInstalled), TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell("", ColumnSpan:=3, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(String.Format("{0:N2}", p.kWAbsorbed), TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCell(_strings.LocalizedString("Summaries"), colspan:=2, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(String.Format("{0:N2}", p.kWInstalled), nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell("", colspan:=3, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(String.Format("{0:N2}", p.kWAbsorbed), nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             ' The text cell spans six columns and the value cell below takes the seventh. The
             ' value is the difference between final and absorbed power, not the printed product.
@@ -359,14 +359,14 @@ Public Class ListOfLoadsAlt : Inherits Section
             .AddCell(String.Format("{0}{1:N2}x{2:N2} = ", _
                                    _strings.LocalizedString("SpareFactor_"), _
                                    p.SpareFactor, _
-                                   p.kWAbsorbed), ColumnSpan:=6, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, _
-                                    RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, _
-                                        BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+                                   p.kWAbsorbed), colspan:=6, nBorderTop:=0.02, nBorderLeft:=0.02, _
+                                    nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, _
+                                        nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             ' The difference is formatted with N2 to match the other kW cells.
-            .AddCell((p.kWFinalAbsorbed - p.kWAbsorbed).ToString("N2"), TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCell((p.kWFinalAbsorbed - p.kWAbsorbed).ToString("N2"), nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
-            .AddCell(_strings.LocalizedString("FinalAbsorbedPower"), ColumnSpan:=6, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCell(String.Format("{0:N2}", p.kWFinalAbsorbed), TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCell(_strings.LocalizedString("FinalAbsorbedPower"), colspan:=6, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCell(String.Format("{0:N2}", p.kWFinalAbsorbed), nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .KeepTogether = True
         End With
@@ -381,16 +381,16 @@ Public Class ListOfLoadsAlt : Inherits Section
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
             .Cell_ActiveBackColor = Nothing
             .AddCell(_strings.LocalizedString("PhaseLoadDistribution"), _doc.GetStyle("HeaderLarge"),
-                Document.ParentCellColor, Style.HorizontalAlignments.center, , 5, TopBorderWidth:=0.02, RightBorderWidth:=0.02,
-                BottomBorderWidth:=0.02, LeftBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05,
-                LeftPadding:=0.05, RightPadding:=0.05)
+                Document.ParentCellColor, Style.HorizontalAlignments.center, , 5, nBorderTop:=0.02, nBorderRight:=0.02,
+                nBorderBottom:=0.02, nBorderLeft:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05,
+                nPaddingLeft:=0.05, nPaddingRight:=0.05)
 
             .Cell_ActiveStyle = _doc.GetStyle("Small")
             ' Phase percentages R, S and T are shown as L1, L2 and L3. The trailing " " fills the
             ' fifth column, which takes 40% of the width.
-            .AddCells(New String() {_strings.LocalizedString("PhaseL1"), String.Format("{0:N1} %", p.PhaseRPercent), "I<sub>L1</sub>", String.Format("{0:N1} A", p.I_L1), " "}, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCells(New String() {_strings.LocalizedString("PhaseL2"), String.Format("{0:N1} %", p.PhaseSPercent), "I<sub>L2</sub>", String.Format("{0:N1} A", p.I_L2), " "}, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
-            .AddCells(New String() {_strings.LocalizedString("PhaseL3"), String.Format("{0:N1} %", p.PhaseTPercent), "I<sub>L3</sub>", String.Format("{0:N1} A", p.I_L3), " "}, TopBorderWidth:=0.02, LeftBorderWidth:=0.02, RightBorderWidth:=0.02, BottomBorderWidth:=0.02, TopPadding:=0.05, BottomPadding:=0.05, LeftPadding:=0.05, RightPadding:=0.05)
+            .AddCells(New String() {_strings.LocalizedString("PhaseL1"), String.Format("{0:N1} %", p.PhaseRPercent), "I<sub>L1</sub>", String.Format("{0:N1} A", p.I_L1), " "}, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCells(New String() {_strings.LocalizedString("PhaseL2"), String.Format("{0:N1} %", p.PhaseSPercent), "I<sub>L2</sub>", String.Format("{0:N1} A", p.I_L2), " "}, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
+            .AddCells(New String() {_strings.LocalizedString("PhaseL3"), String.Format("{0:N1} %", p.PhaseTPercent), "I<sub>L3</sub>", String.Format("{0:N1} A", p.I_L3), " "}, nBorderTop:=0.02, nBorderLeft:=0.02, nBorderRight:=0.02, nBorderBottom:=0.02, nPaddingTop:=0.05, nPaddingBottom:=0.05, nPaddingLeft:=0.05, nPaddingRight:=0.05)
             .KeepTogether = True
 
         End With

@@ -59,7 +59,7 @@ Namespace Reports
                     Dim tbl As New Table(PageNetWidth, {5, 19, 9, 21, 12, 10, 10, 14}) With {.Cell_ActiveBackColor = Document.ReportTableHeaderColor, .Cell_ActiveStyle = _doc.GetStyle("Small")}
                     ' The category caption spans all eight columns in a single row.
                     tbl.AddCell(String.Format("{0}{1}", _strings.LocalizedString("LoadType"), lc.Name), _doc.GetStyle(Documents.Style.StyleType.Normal), Nothing, , , 8, 1)
-                    tbl.AddCell($"<b>{_strings.LocalizedString("No")}</b>", Nothing, Nothing, Documents.Style.HorizontalAlignments.Center, ColumnSpan:=1, RowSpan:=1)
+                    tbl.AddCell($"<b>{_strings.LocalizedString("No")}</b>", Nothing, Nothing, Documents.Style.HorizontalAlignments.Center, colspan:=1, rowspan:=1)
                     tbl.AddCell($"<b>{_strings.LocalizedString("Switchboard")}</b>")
                     tbl.AddCell($"<b>{_strings.LocalizedString("SlNo")}</b>", Nothing, Nothing, Documents.Style.HorizontalAlignments.Center, , 1, 1)
                     tbl.AddCell($"<b>{_strings.LocalizedString("LoadName")}</b>", Nothing, Nothing, Documents.Style.HorizontalAlignments.Center, , 1, 1)

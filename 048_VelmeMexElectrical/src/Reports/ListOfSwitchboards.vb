@@ -57,32 +57,32 @@ Namespace Reports
                 .Cell_ActiveStyle = _doc.GetStyle(Documents.Style.StyleSize.ExtraSmall, Documents.Style.StyleTint.Headers)
                 .Cell_ActiveHorizontalAlignment = Documents.Style.HorizontalAlignments.Center
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
-                .AddCell(_strings.LocalizedString("General"), columnSpan:=5, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("InstalledPower"), columnSpan:=5, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell("", columnSpan:=3, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("SupplyCable"), columnSpan:=4, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                .AddCell(_strings.LocalizedString("General"), colspan:=5, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("InstalledPower"), colspan:=5, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell("", colspan:=3, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("SupplyCable"), colspan:=4, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
 
-                .AddCell(_strings.LocalizedString("Nr"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Code"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                .AddCell(_strings.LocalizedString("Nr"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Code"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                 ' Localized labels may contain "<br>", which becomes a line break so the long
                 ' heading wraps inside its narrow column.
-                .AddCell(Replace(_strings.LocalizedString("SupplySwitchboard"), "<br>", vbCrLf), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Description"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(Replace(_strings.LocalizedString("OperationVoltage"), "<br>", vbCrLf), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Lighting"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Sockets"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Motors"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("SubSwitchboards"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Sum"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell($"{_strings.LocalizedString("Abs")}{vbCrLf}{_strings.LocalizedString("Power")}", bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("cosf"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Current"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Cable"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("Length"), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCell(_strings.LocalizedString("VoltageDrop"), columnSpan:=2, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                .AddCell(Replace(_strings.LocalizedString("SupplySwitchboard"), "<br>", vbCrLf), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Description"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(Replace(_strings.LocalizedString("OperationVoltage"), "<br>", vbCrLf), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Lighting"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Sockets"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Motors"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("SubSwitchboards"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Sum"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell($"{_strings.LocalizedString("Abs")}{vbCrLf}{_strings.LocalizedString("Power")}", nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("cosf"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Current"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Cable"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("Length"), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCell(_strings.LocalizedString("VoltageDrop"), colspan:=2, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
 
-                .AddCells({"", "", "", "", "", "", "", "", "", "", "P", "", "Ib", "", "L", "ΔU<sub>max</sub>", "ΔU<sub>act</sub>"}, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                .AddCells({"", "", "", "", "", "(kW)", "(kW)", "(kW)", "(kW)", "(kW)", "(kW)", "", "(Α)", "", "(m)", "(%)", "(%)"}, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                .AddCells({"", "", "", "", "", "", "", "", "", "", "P", "", "Ib", "", "L", "ΔU<sub>max</sub>", "ΔU<sub>act</sub>"}, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                .AddCells({"", "", "", "", "", "(kW)", "(kW)", "(kW)", "(kW)", "(kW)", "(kW)", "", "(Α)", "", "(m)", "(%)", "(%)"}, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                 ' The header rows use the tinted style and background. These two settings switch
                 ' the board rows back to the plain small style with no fill.
                 .Cell_ActiveStyle = _doc.GetStyle(Documents.Style.StyleSize.ExtraSmall)
@@ -90,31 +90,31 @@ Namespace Reports
                 For Each p In _listPinakes
                     ' The row number comes from the board's position in the list. IndexOf returns
                     ' the first match, so a board listed twice shows the same number on both rows.
-                    .AddCell((_listPinakes.IndexOf(p) + 1), bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell(p.ShortName.ToString, horizontalAlignment:=Style.HorizontalAlignments.Center, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                    .AddCell((_listPinakes.IndexOf(p) + 1), nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell(p.ShortName.ToString, aHorizontalAlignment:=Style.HorizontalAlignments.Center, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                     ' Every listed board needs a ParentNode, because its ShortName is read without
                     ' a check.
-                    .AddCell(p.ParentNode.ShortName, horizontalAlignment:=Style.HorizontalAlignments.Center, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell(p.Name, horizontalAlignment:=Style.HorizontalAlignments.Center, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell(p.WorkingVoltage, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                    .AddCell(p.ParentNode.ShortName, aHorizontalAlignment:=Style.HorizontalAlignments.Center, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell(p.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Center, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell(p.WorkingVoltage, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                     ' Medium-voltage boards still get five cells, left blank, so the absorbed
                     ' power and cable columns stay under their headings.
                     If p.NodeVoltageType <> NodeTypeID.MediumVoltage Then
                         ' N1 shows one decimal using the current culture's separators, so 12.345
                         ' kW prints as "12.3".
-                        .AddCells({$"{p.kWOfLights:N1}", $"{p.kWOfSockets:N1}", $"{p.kWOfMotors:N1}", $"{p.kWOfSubpanels:N1}", $"{p.kWInstalled:N1}"}, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                        .AddCells({$"{p.kWOfLights:N1}", $"{p.kWOfSockets:N1}", $"{p.kWOfMotors:N1}", $"{p.kWOfSubpanels:N1}", $"{p.kWInstalled:N1}"}, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                     Else
-                        .AddCells({"", "", "", "", ""}, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                        .AddCells({"", "", "", "", ""}, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                     End If
-                    .AddCell($"{p.kWFinalAbsorbed:N1}", bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                    .AddCell($"{p.kWFinalAbsorbed:N1}", nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                     ' cosf and the voltage drops use N2 so small differences stay visible, for
                     ' example 0.856 prints as "0.86".
-                    .AddCell($"{p.cosf:N2}", bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell($"{p.IncomerCable.Ib:N1}", bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell(p.IncomerCable.Form, horizontalAlignment:=Style.HorizontalAlignments.Center, bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell($"{p.IncomerCable.Length:N1}", bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell($"{p.IncomerCable.DUmax:N2}", bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
-                    .AddCell($"{p.IncomerCable.DU:N2}", bottomBorderLineWidth:=0.02, rightBorderLineWidth:=0.02, leftBorderLineWidth:=0.02, topBorderLineWidth:=0.02)
+                    .AddCell($"{p.cosf:N2}", nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell($"{p.IncomerCable.Ib:N1}", nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell(p.IncomerCable.Form, aHorizontalAlignment:=Style.HorizontalAlignments.Center, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell($"{p.IncomerCable.Length:N1}", nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell($"{p.IncomerCable.DUmax:N2}", nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
+                    .AddCell($"{p.IncomerCable.DU:N2}", nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                 Next
             End With
             Return t

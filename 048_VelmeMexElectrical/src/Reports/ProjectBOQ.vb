@@ -78,7 +78,7 @@ Namespace Reports
 					' Numbering is 1-based from IndexOf, so a repeated item would repeat its
 					' number.
 					.AddCell((boq.IndexOf(i) + 1).ToString)
-					.AddCell(i.Description, DestHorizontalAlignment:=Style.HorizontalAlignments.Left)
+					.AddCell(i.Description, aHorizontalAlignment:=Style.HorizontalAlignments.Left)
 					.AddCell(i.NominalValue)
 					.AddCell(i.QuantityWithUnit)
 					' This uses the same condition as the header, so product numbers only show

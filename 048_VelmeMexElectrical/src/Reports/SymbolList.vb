@@ -91,7 +91,7 @@ Namespace Reports
                 ' Each symbol file is rendered into the shared drawing as a 300 by 300 image on
                 ' white.
                 Dim img = vdUtil.Documents.DrawingFileToImage(_dc.Document, Symbol.BlockFullPath, Color.White, 300, 300, False, False, 0)
-                Dim cell = New Table.Cell(Image:=New Image(img, 3S), HorizontalAlignment:=Style.HorizontalAlignments.Centre, VerticalAlignment:=Style.VerticalAlignments.Middle)
+                Dim cell = New Table.Cell(cContent:=New Image(img, 3S), aHorizontalAlignment:=Style.HorizontalAlignments.Centre, aVerticalAlignment:=Style.VerticalAlignments.Middle)
                 ' Exactly two cells per symbol, picture then name, keep each symbol on one row of
                 ' the two-column table.
                 oTable.AddCell(cell)

@@ -36,6 +36,105 @@ Namespace Elements
             End Get
         End Property
 
+        ''' <summary>
+        ''' The heat generator the pipe starts at, or Nothing when its start is another element.
+        ''' </summary>
+        Public ReadOnly Property FromHeatGenerator As HeatGenerator
+            Get
+                Return TryCast(FromElement, HeatGenerator)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The heat generator the pipe ends at, or Nothing when its end is another element.
+        ''' </summary>
+        Public ReadOnly Property ToHeatGenerator As HeatGenerator
+            Get
+                Return TryCast(ToElement, HeatGenerator)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The underfloor circuit the pipe starts at, or Nothing when its start is another element.
+        ''' </summary>
+        Public ReadOnly Property FromUnderfloorCircuit As UnderfloorCircuit
+            Get
+                Return TryCast(FromElement, UnderfloorCircuit)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The underfloor circuit the pipe ends at, or Nothing when its end is another element.
+        ''' </summary>
+        Public ReadOnly Property ToUnderfloorCircuit As UnderfloorCircuit
+            Get
+                Return TryCast(ToElement, UnderfloorCircuit)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The buffer tank the pipe starts at, or Nothing when its start is another element.
+        ''' </summary>
+        Public ReadOnly Property FromBufferTank As BufferTank
+            Get
+                Return TryCast(FromElement, BufferTank)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The buffer tank the pipe ends at, or Nothing when its end is another element.
+        ''' </summary>
+        Public ReadOnly Property ToBufferTank As BufferTank
+            Get
+                Return TryCast(ToElement, BufferTank)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The air diffuser the pipe starts at, or Nothing when its start is another element.
+        ''' </summary>
+        Public ReadOnly Property FromAirDiffuser As AirDiffuser
+            Get
+                Return TryCast(FromElement, AirDiffuser)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The air diffuser the pipe ends at, or Nothing when its end is another element.
+        ''' </summary>
+        Public ReadOnly Property ToAirDiffuser As AirDiffuser
+            Get
+                Return TryCast(ToElement, AirDiffuser)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The fan coil unit the pipe starts at, or Nothing when its start is another element.
+        ''' </summary>
+        Public ReadOnly Property FromFanCoilUnit As FanCoilUnit
+            Get
+                Return TryCast(FromElement, FanCoilUnit)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The fan coil unit the pipe ends at, or Nothing when its end is another element.
+        ''' </summary>
+        Public ReadOnly Property ToFanCoilUnit As FanCoilUnit
+            Get
+                Return TryCast(ToElement, FanCoilUnit)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The underfloor circuit at either end of the pipe, the start first; Nothing when neither end is one.
+        ''' </summary>
+        Public ReadOnly Property UnderfloorCircuit As UnderfloorCircuit
+            Get
+                Return If(FromUnderfloorCircuit, ToUnderfloorCircuit)
+            End Get
+        End Property
+
     End Class
 
 End Namespace

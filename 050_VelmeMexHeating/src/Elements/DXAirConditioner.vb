@@ -522,7 +522,7 @@ Namespace Elements
         End Property
 
 
-        Public Property ModelSizing As Sizing Implements IPipeConnectableElement.Sizing
+        Public Property ModelSizing As Sizing
             Get
                 Return Me._ModelSizing.Value
             End Get
@@ -551,7 +551,7 @@ Namespace Elements
             End Set
         End Property
 
-        Public Property ProductModel As Model Implements IPipeConnectableElement.Model
+        Public Property ProductModel As Model
             Get
                 Return CType(Me._Model.Obj , Model)
             End Get
@@ -569,7 +569,7 @@ Namespace Elements
         Public Sub SizeModel()
 
             ' A designer-fixed model is never replaced, not even when loads or percentages change.
-            If Me.ModelSizing = Sizing.FixedByDesigner Then Exit Sub
+            If Me.ModelSizing = Sizing.ByUser Then Exit Sub
 
             ' The minimums are the element's percentage share of the room loads. For example, 60%
             ' of a QN of 3000 gives QHmin 1800. Without a room both loads are 0, so the first
@@ -1136,8 +1136,8 @@ Namespace Elements
         ''' <summary>
         ''' Subclasses supply the ports that UpdateGeometry turns into the inlet and outlet links.
         ''' </summary>
-        Public MustOverride ReadOnly Property ConnectionPortInletOnModel As ConnectionPort Implements IPipeConnectableElement.ConnectionPortInletOnModel
-        Public MustOverride ReadOnly Property ConnectionPortOutletOnModel As ConnectionPort Implements IPipeConnectableElement.ConnectionPortOutletOnModel
+        Public MustOverride ReadOnly Property ConnectionPortInletOnModel As ConnectionPort
+        Public MustOverride ReadOnly Property ConnectionPortOutletOnModel As ConnectionPort
 
 
         ''' <summary>

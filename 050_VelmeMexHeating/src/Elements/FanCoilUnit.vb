@@ -499,7 +499,7 @@ Public Class FanCoilUnit
         Else
             Qmin = Pc_H_max
         End If
-        If ModelSizing <> Sizing.Automatic OrElse ModelTable Is Nothing OrElse ModelTable.Models.Count = 0 Then Exit Sub
+        If ModelSizing <> Sizing.Auto OrElse ModelTable Is Nothing OrElse ModelTable.Models.Count = 0 Then Exit Sub
         Dim qc = ROOM_QnCT_PERCENT / 100 * RoomQnCT
         Dim models = ModelTable.Models.Cast(Of FCUModel).OrderBy(Function(m) m.GetQHc(FanSpeed, HeatingWaterTemperature)).ToList
         Dim chosen = models.FirstOrDefault(Function(m) m.GetQHc(FanSpeed, HeatingWaterTemperature) >= Qmin AndAlso

@@ -78,7 +78,7 @@ Namespace Elements
             Dim LCH2 As Double = 0
             Dim TubeZita As Double = 0
 
-            If Me.ModelSizing = Piping.Elements.Sizing.Automatic Then
+            If Me.ModelSizing = Piping.Elements.Sizing.Auto Then
                 Dim probeName = CType(Model, VelmeMex.Products.Model).Name
                 Dim found = False
                 ' The first model in table order that passes all three limits (D2 ≥ Dmin, velocity
@@ -111,7 +111,7 @@ Namespace Elements
             End If
             ' This runs after automatic sizing, so an underfloor route with circuits always ends
             ' up with its floor system's tube model, whatever the sizing picked.
-            If RouteType = RouteTypes.UnderFloorHeating Then
+            If RouteType = RouteTypes.UnderFloorCircuit Then
                 If UnderFloorCircuits.Count > 0 Then
                     Model = UnderFloorCircuits(0).FloorHeatingSystem.TubeModel
                 End If
@@ -244,7 +244,7 @@ Namespace Elements
             Dim LQ As Double = 0
 
             Select Case RouteType
-                Case Piping.Elements.PipeRoute.RouteTypes.UnderFloorHeating
+                Case Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit
                     For Each uf In UnderFloorCircuits
                         LQ += uf.Q_HK
                     Next

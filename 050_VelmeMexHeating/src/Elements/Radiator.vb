@@ -375,7 +375,7 @@ Public Class Radiator
             Qmin = (REDUCTION_FACTOR_PERCENT / 100 + 1) * Pn
         End If
         Qmin60 = CoefK * Qmin
-        If ModelSizing = Sizing.Automatic AndAlso ModelTable IsNot Nothing AndAlso ModelTable.Models.Count > 0 Then
+        If ModelSizing = Sizing.Auto AndAlso ModelTable IsNot Nothing AndAlso ModelTable.Models.Count > 0 Then
             Dim chosen = ModelTable.Models.Cast(Of RadiatorModel).
                 Where(Function(m) m.GetPn(thita_V) >= Qmin60).
                 OrderBy(Function(m) m.GetPn(thita_V)).FirstOrDefault

@@ -116,7 +116,7 @@ Namespace Elements
             ' This runs after UpdateGeometry because Area reads the built geometry and
             ' ConnectionPipeLength needs Floor.
             CalculateHeatOutput()
-            pipeRoute.ModelSizing = Piping.Elements.Sizing.QQ_Sizing
+            pipeRoute.ModelSizing = Piping.Elements.Sizing.ByUser
         End Sub
 
 #End Region
@@ -1671,7 +1671,7 @@ Namespace Elements
         ''' <summary>
         ''' Returns <see cref="PipeRoute"/>'s of the connected connectionpipes
         ''' </summary>
-        Public Function GetDistinctPipeRoutes() As IEnumerable(Of Piping.Elements.PipeRoute)
+        Public Function GetDistinctPipeRoutes() As IEnumerable(Of Piping.Elements.PipeRoute) Implements IPipeConnectableElement.GetDistinctPipeRoutes
             Dim List = New ExtendedList(Of Piping.Elements.PipeRoute)
 
             ' At most one route is returned: the supply pipe's, or the return pipe's when no
@@ -3669,7 +3669,7 @@ Namespace Elements
             Return String.Empty
         End Function
 
-        Public Function GetHotInletPoint() As Point Implements IPipeConnectableElement.GetHotInletPoint
+        Public Function GetHotInletPoint() As Point
             ' First throws when no free flow point exists, for example once both pipes are
             ' attached.
             Dim cpoints = GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.FlowPipe).ToList()
@@ -3689,7 +3689,7 @@ Namespace Elements
             Return res
         End Function
 
-        Public Function GetConnectionSnapLines() As Line() Implements IPipeConnectableElement.GetConnectionSnapLines
+        Public Function GetConnectionSnapLines() As Line()
             Return {GetSupplyConnectionSnapLine(), GetReturnConnectionSnapLine()}
         End Function
 

@@ -281,7 +281,7 @@ Namespace Reports
         ''' </summary>
         Private ReadOnly Property UnderFloorPipeRoutes As List(Of PipeRoute)
             Get
-                Return _project.PipeRoutes.Where(Function(pr) pr.RouteType = VelmeMex.Piping.Elements.PipeRoute.RouteTypes.UnderFloor). _
+                Return _project.PipeRoutes.Where(Function(pr) pr.RouteType = VelmeMex.Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit). _
                     Cast(Of PipeRoute).ToList()
             End Get
         End Property

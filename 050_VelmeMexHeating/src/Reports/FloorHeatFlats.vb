@@ -73,7 +73,7 @@ Namespace Reports
         Private Function FlatUFPipeRoutes(flat As Flat) As List(Of PipeRoute)
             ' A route is kept if any of its circuits lies in the flat, and then all of its
             ' circuits are listed. Circuits with no room give Nothing and never match.
-            Return _project.PipeRoutes.Where(Function(pr) pr.RouteType = Piping.Elements.PipeRoute.RouteTypes.UnderFloor).Cast(Of PipeRoute).Where(Function(pr) pr.UnderFloorCircuits.Any(Function(uc) uc.Room?.ArchRoom.Flat Is flat)).ToList
+            Return _project.PipeRoutes.Where(Function(pr) pr.RouteType = Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit).Cast(Of PipeRoute).Where(Function(pr) pr.UnderFloorCircuits.Any(Function(uc) uc.Room?.ArchRoom.Flat Is flat)).ToList
         End Function
 
         ' ΔΗΜΙΟΥΡΓΙΑ ΠΙΝΑΚΑ Q/T

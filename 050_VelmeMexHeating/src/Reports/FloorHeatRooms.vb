@@ -224,7 +224,7 @@ Public Class FloorHeatRooms
         Get
             Dim l As New List(Of PipeRoute)
             For Each pr As PipeRoute In _project.PipeRoutes.Cast(Of PipeRoute).ToList
-                If pr.RouteType = PipeRoute.RouteTypes.UnderFloorHeating Then
+                If pr.RouteType = PipeRoute.RouteTypes.UnderFloorCircuit Then
                     If pr.UnderFloorCircuits.Count > 0 Then
                         If pr.UnderFloorCircuits.ElementAtOrDefault(0).Room Is room Then l.Add(pr)
                     End If

@@ -146,7 +146,7 @@ Namespace Reports
 				' Underfloor circuits use the underfloor supply temperature; every other route
 				' type uses the radiator setting.
 				Dim Thita_v As Double = _project.HeatingSettings.Thita_V_RAD
-				If opc.RouteType = PipeRoute.RouteTypes.Underfloor Then
+				If opc.RouteType = PipeRoute.RouteTypes.UnderFloorCircuit Then
 					Thita_v = _project.HeatingSettings.Thita_V_H_UF
 				End If
 

@@ -253,7 +253,7 @@ Namespace Sketches
             If leadingPR IsNot Nothing Then
                 If TypeOf skFather Is Piping.Sketches.RiserManifoldSketch Then
                     Dim rmSk1 As Piping.Sketches.RiserManifoldSketch = skFather
-                    If leadingPR.RouteType = Piping.Elements.PipeRoute.RouteTypes.Branch Then
+                    If leadingPR.RouteType = Piping.Elements.PipeRoute.RouteTypes.RiserBranch Then
                         P1 = skChild.PrimarySupplyPoint
                         P11 = rmSk1.GetNextSecondarySupplyPoint(leadingPR)
                         P2 = skChild.PrimaryReturnPoint
@@ -295,7 +295,7 @@ Namespace Sketches
             ' manifold. Each element then takes its supply from the father's return point, and
             ' only the route's last loop element returns to the manifold.
             If P1 Is Nothing OrElse P11 Is Nothing Then
-                If leadingPR IsNot Nothing AndAlso Not leadingPR.RouteType = Piping.Elements.PipeRoute.RouteTypes.Branch Then
+                If leadingPR IsNot Nothing AndAlso Not leadingPR.RouteType = Piping.Elements.PipeRoute.RouteTypes.RiserBranch Then
                     Dim rmSK As Piping.Sketches.RiserManifoldSketch = _ElementSketches(leadingPR.FromElement)
                     P1 = skChild.PrimarySupplyPoint
                     P11 = skFather.PrimaryReturnPoint
@@ -568,7 +568,7 @@ Namespace Sketches
                     Select Case p.RouteType
                         ' Loop and underfloor routes get their own tables, so they are excluded
                         ' here. Every other route type counts as a main branch.
-                        Case Piping.Elements.PipeRoute.RouteTypes.Loop, Piping.Elements.PipeRoute.RouteTypes.UnderFloor
+                        Case Piping.Elements.PipeRoute.RouteTypes.LoopCircuit, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit
                         Case Else
                             lst.Add(p)
                     End Select
@@ -586,7 +586,7 @@ Namespace Sketches
 
             For Each p As Heating.Elements.PipeRoute In _Project.PipeRoutes
                 Select Case p.RouteType
-                    Case Piping.Elements.PipeRoute.RouteTypes.Loop
+                    Case Piping.Elements.PipeRoute.RouteTypes.LoopCircuit
                         lst.Add(p)
                 End Select
             Next
@@ -598,7 +598,7 @@ Namespace Sketches
 
             For Each p As Heating.Elements.PipeRoute In _Project.PipeRoutes
                 Select Case p.RouteType
-                    Case Piping.Elements.PipeRoute.RouteTypes.UnderFloor
+                    Case Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit
                         lst.Add(p)
                 End Select
             Next

@@ -492,7 +492,7 @@ Namespace Sketches
 			Dim count As Integer = 0
 			' Each outgoing pipe route becomes one row, and the manifold name is repeated on every
 			' row.
-			For Each pipe0 As PipeRoute In man.OutgoingPipeRoutes
+			For Each pipe0 As Piping.Elements.PipeRoute In man.OutgoingPipeRoutes
 				Dim l As New List(Of String)
 				count += 1
 				l.Add(man.Name)
@@ -534,7 +534,7 @@ Namespace Sketches
 			Dim edges As List(Of Graphs.Connector) = Graphs.Node.GetConnectionsBilateral(g)
 			For Each edge As Graphs.Connector In edges
 				' Every edge Tag must be a ConnectionPipe, or this CType throws.
-				Dim con As ConnectionPipe = CType(edge.Tag, ConnectionPipe)
+				Dim con As Piping.Elements.ConnectionPipe = CType(edge.Tag, Piping.Elements.ConnectionPipe)
 				Dim name As String = ""
 				Dim rf As Dictionary(Of String, String) =
 						Localization.ResourceFiles.LoadLocalizedObjectInfo(con.ResourceFile, Applications.Application.Current.Language)
@@ -542,7 +542,7 @@ Namespace Sketches
 				' equal to "", so no ": " separator is added in that case.
 				rf.TryGetValue("ObjectName", name)
 				If name <> "" Then name = name & ": "
-				Dim cnCol As System.Drawing.Color = CType(edge.Tag, ConnectionPipe).Color
+				Dim cnCol As System.Drawing.Color = CType(edge.Tag, Piping.Elements.ConnectionPipe).Color
 				Dim edgeLine As New vdLine(document, New gPoint(edge.Parent.x, edge.Parent.y, edge.Parent.z), New gPoint(edge.Node.x, edge.Node.y, edge.Node.z))
 				edgeLine.Layer = document.Layers.FindName("Edges")
 				edgeLine.PenColor.SystemColor = cnCol
@@ -566,7 +566,7 @@ Namespace Sketches
 				txt.ToolTip = name & con.TextInfo
 				' A pipe carrying both fluids has its label moved 0.12 to the right of the edge.
 				' That puts it 0.06 on the other side, for example (0.45, -0.06).
-				If (CType(edge.Tag, ConnectionPipe).PipeFluid = PipeRunningFluid.Both) Then
+				If (CType(edge.Tag, Piping.Elements.ConnectionPipe).PipeFluid = PipeRunningFluid.Both) Then
 					txt.InsertionPoint = txt.InsertionPoint.Polar(mainAngle - UP, 0.12)
 				End If
 				txt.VerJustify = VdConstVerJust.VdTop

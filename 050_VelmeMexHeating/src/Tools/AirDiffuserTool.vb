@@ -387,7 +387,7 @@ Public Class AirDiffuserTool
 
                 ' The model can be picked by hand only under manual sizing.
                 ' PropertyGrid_ChangedData keeps this in step when ModelSizing changes.
-                .AllowEdit = dif.ModelSizing = Sizing.Manual
+                .AllowEdit = dif.ModelSizing = Sizing.ByUser
 
             End With
 
@@ -461,7 +461,7 @@ Public Class AirDiffuserTool
         ' recalculated after Q_User, are shown again.
         Select Case propertyItem.FullPath.ToLowerInvariant
             Case "modelsizing"
-                propGrid.Properties("Model").AllowEdit = BoundObject.ModelSizing = Sizing.Manual
+                propGrid.Properties("Model").AllowEdit = BoundObject.ModelSizing = Sizing.ByUser
             Case "noofspigots"
                 propGrid.Properties("SpigotDistance").Visible = BoundObject.NoOfSpigots > 1
             Case "unbound_modeltable" '2019.1
@@ -521,7 +521,7 @@ Public Class AirDiffuserTool
                         ' on those with manual sizing; the others keep their current model.
                         For Each diffuser As AirDiffuser In selection
                             changes.Add(New UndoableChange(diffuser, "ModelTable", menuModel.Table, diffuser.ModelTable, Nothing, ""))
-                            If diffuser.ModelSizing = Sizing.Manual Then
+                            If diffuser.ModelSizing = Sizing.ByUser Then
                                 changes.Add(New UndoableChange(diffuser, "Model", menuModel, diffuser.Model, Nothing, ""))
                             End If
                             propertyGrid.Properties("UNBOUND_ModelTable").UnboundValue = menuModel.Table.Name
@@ -698,7 +698,7 @@ Public Class AirDiffuserTool
         ' fallback below replaces it. So a tool built with UnDefined gets whichever side its raw
         ' enum value selects, not the side a CeilingMounted tool would get.
         Dim diffuser = New AirDiffuser(nm, point, Angle(), CurrentElevation(), SelectedModel.AirDiffuserTable, SelectedModel, ActiveProject.Building.ActiveFloor, room, ActiveProject) With
-                     {.ModelSizing = Sizing.Manual, .Operation = _DiffuserOperation, .Installation = _DiffuserInstallation,
+                     {.ModelSizing = Sizing.ByUser, .Operation = _DiffuserOperation, .Installation = _DiffuserInstallation,
                      .PlenumSide = If(CInt(_DiffuserInstallation) = 0, ModelConnection.Sides.Side1, ModelConnection.Sides.Side6)}
         With diffuser
             ' A tool with an UnDefined operation or installation places supply-air,

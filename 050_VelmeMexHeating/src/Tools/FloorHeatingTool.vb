@@ -2108,8 +2108,8 @@ Public Class FloorHeatingTool
         Dim Name As String = labler.GetNewName(GetType(Elements.UnderfloorCircuit))
         ' The route takes the number part of the circuit name, so circuit and route numbers match.
         Dim PipeRouteName As String = String.Format("UF{0}", labler.GetNumberPartOfName(Name))
-        Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloor, PipeRouteName, DefaultSystem.TubeModel)
-        Pipeline.ModelSizing = Piping.Elements.Sizing.ID
+        Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit, PipeRouteName, DefaultSystem.TubeModel)
+        Pipeline.ModelSizing = Piping.Elements.Sizing.ByUser
         ' Route and circuit are added in the same command, so one undo removes both.
         c.Add(Undo.UndoableChange.AddToList(Pipeline, _Project.PipeRoutes))
 
@@ -2181,8 +2181,8 @@ Public Class FloorHeatingTool
         Dim labler As New ElementLabeler(Building)
         Dim Name As String = labler.GetNewName(GetType(Elements.UnderfloorCircuit))
         Dim PipeRouteName As String = "UF" & labler.GetNumberPartOfName(Name)
-        Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloor, PipeRouteName, DefaultSystem.TubeModel)
-        Pipeline.ModelSizing = Piping.Elements.Sizing.ID
+        Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit, PipeRouteName, DefaultSystem.TubeModel)
+        Pipeline.ModelSizing = Piping.Elements.Sizing.ByUser
         c.Add(Undo.UndoableChange.AddToList(Pipeline, _Project.PipeRoutes))
 
         Dim Room As Room = _Project.GetRoom(_Room)

@@ -899,7 +899,7 @@ Namespace Tools
 					' Under automatic sizing SizeModel picks the model, so the Model row is
 					' editable only for manual sizing. It is re-evaluated when ModelSizing
 					' changes.
-					.AllowEdit = hel.ModelSizing = Piping.Elements.Sizing.Manually
+					.AllowEdit = hel.ModelSizing = Piping.Elements.Sizing.ByUser
 				End With
 				
 				With proGrid.Properties("Point")
@@ -1030,7 +1030,7 @@ Namespace Tools
 					BoundObject.Calculate()
 				
 				Case "modelsizing"
-					propGrid.Properties("Model").AllowEdit = BoundObject.ModelSizing = Piping.Elements.Sizing.Manually
+					propGrid.Properties("Model").AllowEdit = BoundObject.ModelSizing = Piping.Elements.Sizing.ByUser
 				
 				' Rebuilds the Model choices from the element's current table. Model-dependent
 				' rows are hidden when no model is set.
@@ -1167,7 +1167,7 @@ Namespace Tools
 								changes.AddRange(GetRadiatorTableChanges(CType(rad, Radiator), model.Table, False))
 							Else
 								changes.Add(New UndoableChange(rad, "ModelTable", model.Table, rad.ProductTable, Nothing))
-								If rad.ModelSizing = Piping.Elements.Sizing.Manually Then
+								If rad.ModelSizing = Piping.Elements.Sizing.ByUser Then
 									changes.Add(New UndoableChange(rad, "Model", model, rad.ProductModel, Nothing))
 								End If
 							End If
@@ -1265,7 +1265,7 @@ Namespace Tools
 			If ApplyChanges Then
 				he.ModelTable = RadTable
 			End If
-			If he.ModelSizing = Piping.Elements.Sizing.Manually Then
+			If he.ModelSizing = Piping.Elements.Sizing.ByUser Then
 				' Under manual sizing the model of the same length is kept, using length 1 when
 				' there is no current model. Example: a current model of length L picks the new
 				' table's model of length L. The first model is used when none matches.
@@ -1918,7 +1918,7 @@ Namespace Tools
 					
 					NewElm = New VelmeMex.Heating.Elements.Radiator(RadiatorName, p, ElementRotationAngle, Me.CurrentElevation +
 						                                        slabElevation, Me.ActiveProject.DefaultRadiatorTable, Me.DefaultRadiatorModel, ConnectionSettings,
-						                                      MyBuilding.ActiveFloor, room, ActiveProject) With {.ModelSizing = Piping.Elements.Sizing.Automatic}
+						                                      MyBuilding.ActiveFloor, room, ActiveProject) With {.ModelSizing = Piping.Elements.Sizing.Auto}
 					
 					DirectCast(NewElm, Radiator).SizeModel()
 				Case HeatEmitterTool.ElementType.FCU_Normal
@@ -1935,7 +1935,7 @@ Namespace Tools
 					Dim FCUName As String = New ElementLabeler(ActiveProject.Building).GetNewFanCoilUnitName
 					NewElm = New VelmeMex.Heating.Elements.FanCoilUnit(FCUName, p, ElementRotationAngle, fcuElevation,
 						                            ActiveProject.DefaultFCUTable, CType(Me.DefaultModel, FCUModel), MyBuilding.ActiveFloor, room, ActiveProject) With {.ModelSizing =
-						Piping.Elements.Sizing.Automatic}
+						Piping.Elements.Sizing.Auto}
 					
 					DirectCast(NewElm, FanCoilUnit).SizeModel()
 				
@@ -1948,7 +1948,7 @@ Namespace Tools
 					Dim FCUName As String = New ElementLabeler(ActiveProject.Building).GetNewFanCoilUnitName
 					Dim fcu = New VelmeMex.Heating.Elements.FanCoilUnit(FCUName, p, ElementRotationAngle, fcuElevation,
 						                            Default_FCUDucted_Table, CType(Me.DefaultModel, FCUModel), MyBuilding.ActiveFloor, room, ActiveProject)
-					fcu.ModelSizing = Piping.Elements.Sizing.Automatic
+					fcu.ModelSizing = Piping.Elements.Sizing.Auto
 					' Matches the XAxisAngle given to the ducted preview in GetActionDrawFigures.
 					fcu.XAxisAngle = 90.0
 					
@@ -1962,7 +1962,7 @@ Namespace Tools
 					' default model through manual sizing and is calculated instead of sized.
 					NewElm = New DHWBoiler(DHWBoilerName, p, ElementRotationAngle, Me.CurrentElevation + slabElevation, 
 						                      ActiveProject.DefaultDHWBoilerTable, CType(Me.DefaultModel, DHWBoilerModel), MyBuilding.ActiveFloor, CType(Me.MyBuilding.ActiveFlat, VelmeMex.Heating.Elements.Flat), ActiveProject) With {.ModelSizing =
-						Piping.Elements.Sizing.Manually}
+						Piping.Elements.Sizing.ByUser}
 					DirectCast(NewElm, DHWBoiler).Calculate()
 
 			End Select

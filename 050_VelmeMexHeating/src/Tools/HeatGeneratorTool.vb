@@ -484,7 +484,7 @@ Namespace Tools
                     pg.UnboundValue = hg.ProductModel
                 End If
                 ' The model can be picked by hand only when sizing is Free.
-                pg.AllowEdit = hg.ModelSizing = Piping.Elements.Sizing.Free
+                pg.AllowEdit = hg.ModelSizing = Piping.Elements.Sizing.ByUser
                 pg = Nothing
 
                 Select Case _Project.HeatingSettings.ObjectLegendEnum
@@ -572,7 +572,7 @@ Namespace Tools
         Public Shared Sub PropertyGrid_ChangedData(propGrid As WindowsForms.XPropertyGrid, cmd As Undo.Command, propertyItem As PropertiesGrid.PropData, BoundObject As Elements.HeatGenerator)
             Select Case propertyItem.FullPath.ToLowerInvariant
                 Case "modelsizing"
-                    propGrid.Properties("Model").AllowEdit = (BoundObject.ModelSizing = Piping.Elements.Sizing.Free)
+                    propGrid.Properties("Model").AllowEdit = (BoundObject.ModelSizing = Piping.Elements.Sizing.ByUser)
 
                 Case "unbound_modeltable"
                     Dim pg As PropertiesGrid.PropData = propGrid.Properties("Model")
@@ -602,7 +602,7 @@ Namespace Tools
                         changes.Add(New Undo.UndoableChange(hgen, "ModelTable", model.Table, hgen.ProductTable))
                         ' The model itself changes only under Free sizing. Otherwise just the
                         ' table changes and the model is left to sizing.
-                        If hgen.ModelSizing = Piping.Elements.Sizing.Free Then
+                        If hgen.ModelSizing = Piping.Elements.Sizing.ByUser Then
                             changes.Add(New Undo.UndoableChange(hgen, "Model", model, hgen.ProductModel))
                         End If
                         ' Only the last change is marked as modifying the element.

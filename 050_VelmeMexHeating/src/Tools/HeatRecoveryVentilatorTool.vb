@@ -307,7 +307,7 @@ Public Class HeatRecoveryVentilatorTool
                 If element.ModelTable IsNot Nothing Then
                     .ComboBoxItems.AddRange(element.ModelTable.Models.Select(Function(m) New XComboItem(m.Name, m)))
                 End If
-                .AllowEdit = element.ModelSizing = Sizing.Fixed
+                .AllowEdit = element.ModelSizing = Sizing.ByUser
             End With
 
             With proGrid.Properties("Point")
@@ -380,7 +380,7 @@ Public Class HeatRecoveryVentilatorTool
             Case "modelsizing"
                 ' Model can be picked by hand only while sizing is Fixed, so the flag is refreshed
                 ' whenever sizing changes.
-                propGrid.Properties("Model").AllowEdit = BoundObject.ModelSizing = Sizing.Fixed
+                propGrid.Properties("Model").AllowEdit = BoundObject.ModelSizing = Sizing.ByUser
             Case "unbound_modeltable"
                 ' The model list is rebuilt from the newly bound table, so it never offers models
                 ' from the previous table.
@@ -440,7 +440,7 @@ Public Class HeatRecoveryVentilatorTool
                 For Each hrv As HeatRecoveryVentilator In selection
                     changes.Add(New UndoableChange(hrv,
                                                    "ModelTable", chosenModel.Table, hrv.ModelTable))
-                    If hrv.ModelSizing = Sizing.Fixed Then
+                    If hrv.ModelSizing = Sizing.ByUser Then
                         changes.Add(New UndoableChange(hrv,
                                                        "Model", chosenModel, hrv.Model, Nothing))
                     End If
@@ -582,7 +582,7 @@ Public Class HeatRecoveryVentilatorTool
         Dim newName = labeler.GetNewHeatRecoveryVentilatorName
 
         Dim element As New HeatRecoveryVentilator(newName, point, Angle, CurrentElevation, SelectedModel.HRVTable, SelectedModel, ActiveProject.Building.ActiveFloor, room, ActiveProject) With {
-            .ModelSizing = Sizing.Fixed}
+            .ModelSizing = Sizing.ByUser}
         ' The element is not added to Building.Elements here. The addition is wrapped in the
         ' command raised below, so whoever handles UndoableCommand performs it and can undo it.
         Dim cmd As New AddElementsCommand(UndoableChange.AddToList(element, ActiveProject.Building.Elements), newName & " added")

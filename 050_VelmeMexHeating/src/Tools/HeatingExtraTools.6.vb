@@ -272,8 +272,8 @@ Implements IEditingTools
                 canDelete = CanDeleteRoom(DirectCast(element, Architectural.Elements.Room), reasons)
             Case TypeOf element Is PipeFitting
                 canDelete = False
-            Case TypeOf element Is ConnectionPipe
-                canDelete = CanDeletePipeRoute(DirectCast(element, ConnectionPipe).PipeRoute, reasons)
+            Case TypeOf element Is Piping.Elements.ConnectionPipe
+                canDelete = CanDeletePipeRoute(DirectCast(element, Piping.Elements.ConnectionPipe).PipeRoute, reasons)
         End Select
 
         Return canDelete
@@ -439,7 +439,7 @@ Implements IEditingTools
             Next
             sl.InitializePropertyGrid(pg, items)
 
-        ElseIf TypeOf selection.Item(0) Is ConnectionPipe OrElse TypeOf selection.Item(0) Is PipeFitting Then
+        ElseIf TypeOf selection.Item(0) Is Piping.Elements.ConnectionPipe OrElse TypeOf selection.Item(0) Is PipeFitting Then
             Dim lp = DirectCast(GetAppSpecificTool("LoopPipeTool"), PipeTool)
             Dim items As New List(Of Architectural.Elements.Element)
             For Each Item In selection

@@ -82,7 +82,7 @@ Partial Public Class frmCalculateAndCheckProject
         xGridRadiators.SetInitiateGridMethod(AddressOf GridRadiators_InitializeLayout)
         xGridFCUs = New XGrid(GridFCUs, WindowsForms.Infragistics.Grids.GridMode.ReadWrite, Application.Current.Language, _Controls.Translations, Name, FanCoilUnit.GridVisibleColumns, 1)
         xGridFCUs.SetInitiateGridMethod(AddressOf GridFCUs_InitializeLayout)
-        xGridPipes = New XGrid(GridPipes, WindowsForms.Infragistics.Grids.GridMode.ReadWrite, Application.Current.Language, _Controls.Translations, Name, PipeRoute.GridVisibleColumns, 1)
+        xGridPipes = New XGrid(GridPipes, WindowsForms.Infragistics.Grids.GridMode.ReadWrite, Application.Current.Language, _Controls.Translations, Name, Elements.PipeRoute.GridVisibleColumns, 1)
         xGridPipes.SetInitiateGridMethod(AddressOf GridPipes_InitializeLayout)
         xGridManifolds = New XGrid(GridManifolds, WindowsForms.Infragistics.Grids.GridMode.ReadWrite, Application.Current.Language, _Controls.Translations, Name, Manifold.GridVisibleColumns, 1)
         xGridManifolds.SetInitiateGridMethod(AddressOf InitiateGrids)

@@ -96,8 +96,8 @@ Public Class Aitisi_Mikrwn_Ergasiwn
   End Sub
 
   Private Sub AddDocumentStyles()
-    Dim style1 As New Style("CalibriBlue", Style.StyleType.Text_Paragraph, "Calibri", 8, Style.HorizontalAlignments.Left, True, False, False, 0, 0, Color.FromArgb(23, 39, 81))
-    Dim style2 As New Style("CalibriBlueHeader", Style.StyleType.Text_Paragraph, "Calibri", 14, Style.HorizontalAlignments.Left, True, False, True, 0, 0, Color.FromArgb(23, 39, 81))
+    Dim style1 As New Style("CalibriBlue", Style.StyleType.Custom, "Calibri", 8, Style.HorizontalAlignments.Left, True, False, False, 0, 0, Color.FromArgb(23, 39, 81))
+    Dim style2 As New Style("CalibriBlueHeader", Style.StyleType.Custom, "Calibri", 14, Style.HorizontalAlignments.Left, True, False, True, 0, 0, Color.FromArgb(23, 39, 81))
     _document.Styles.AddRange({style1, style2})
   End Sub
 

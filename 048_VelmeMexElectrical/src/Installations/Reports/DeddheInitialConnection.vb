@@ -138,18 +138,18 @@ Public Class DeddheInitialConnection : Implements IReportWithFormData
 
         ' Sizes are relative to the plain style. With a plain size of 10, headers are 11, small
         ' text 7 and medium text 6.
-        tableHeaderFontStyle = New Style("TableHeaderFontStyle", Style.StyleType.NonModifiable,
+        tableHeaderFontStyle = New Style("TableHeaderFontStyle", Style.StyleType.Custom,
                                     document.PlainStyle.FontName,
                                     document.PlainStyle.FontSize + 1, Style.HorizontalAlignments.Center, True, False, False)
 
-        smallBoldTextStyle = New Style("SmallBoldFontStyle", Style.StyleType.NonModifiable,
+        smallBoldTextStyle = New Style("SmallBoldFontStyle", Style.StyleType.Custom,
                                       document.PlainStyle.FontName,
                                       document.PlainStyle.FontSize - 3, Style.HorizontalAlignments.Center, True, False, False)
-        smallTextStyle = New Style("SmallFontStyle", Style.StyleType.NonModifiable,
+        smallTextStyle = New Style("SmallFontStyle", Style.StyleType.Custom,
                                       document.PlainStyle.FontName,
                                       document.PlainStyle.FontSize - 3, Style.HorizontalAlignments.Center, False, False, False)
 
-        mediumTextStyle = New Style("MediumFontStyle", Style.StyleType.NonModifiable,
+        mediumTextStyle = New Style("MediumFontStyle", Style.StyleType.Custom,
                                       document.PlainStyle.FontName,
                                       document.PlainStyle.FontSize - 4, Style.HorizontalAlignments.Left, False, False, False)
 
@@ -591,7 +591,7 @@ Public Class DeddheInitialConnection : Implements IReportWithFormData
             ' column-header row, and three rows for the other groups. Changing the header row or
             ' the rows per group means changing these spans too.
             t.AddCell(h, Nothing, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, If(h = "Κινητήρες", 4, 3),
-                      0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.3F, 0.1F, 0.05F, Table.Cell.TextOrientations.VerticalMinus270)
+                      0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.3F, 0.1F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
             If h = "Κινητήρες" Then
                 t.AddCells(DInC.EquipmentDetailsTableHeaders, Nothing, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle)
             End If

@@ -159,10 +159,10 @@ Namespace Installations.Reports
             End With
             ' Sizes are relative to the plain font. With a plain size of 10, the header is 11, the
             ' small styles 7 and the medium style 8.
-            tableHeaderFontStyle = New Style("TableHeaderFontStyle", Style.StyleType.Character, document.PlainStyle.FontName, document.PlainStyle.FontSize + 1, Style.HorizontalAlignments.Center, True, False, False)
-            smallBoldTextStyle = New Style("SmallBoldFontStyle", Style.StyleType.Character, document.PlainStyle.FontName, document.PlainStyle.FontSize - 3, Style.HorizontalAlignments.Center, True, False, False)
-            smallTextStyle = New Style("SmallFontStyle", Style.StyleType.Character, document.PlainStyle.FontName, document.PlainStyle.FontSize - 3, Style.HorizontalAlignments.Center, False, False, False)
-            mediumTextStyle = New Style("MediumFontStyle", Style.StyleType.Character, document.PlainStyle.FontName, document.PlainStyle.FontSize - 2, Style.HorizontalAlignments.Left, False, False, False)
+            tableHeaderFontStyle = New Style("TableHeaderFontStyle", Style.StyleType.Custom, document.PlainStyle.FontName, document.PlainStyle.FontSize + 1, Style.HorizontalAlignments.Center, True, False, False)
+            smallBoldTextStyle = New Style("SmallBoldFontStyle", Style.StyleType.Custom, document.PlainStyle.FontName, document.PlainStyle.FontSize - 3, Style.HorizontalAlignments.Center, True, False, False)
+            smallTextStyle = New Style("SmallFontStyle", Style.StyleType.Custom, document.PlainStyle.FontName, document.PlainStyle.FontSize - 3, Style.HorizontalAlignments.Center, False, False, False)
+            mediumTextStyle = New Style("MediumFontStyle", Style.StyleType.Custom, document.PlainStyle.FontName, document.PlainStyle.FontSize - 2, Style.HorizontalAlignments.Left, False, False, False)
             ' A copy is taken so that setting SpaceAfter to 0 leaves the document's plain style
             ' untouched.
             plainNoSpaceAfter = Me.document.PlainStyle.Copy()
@@ -514,7 +514,7 @@ Namespace Installations.Reports
                 ' column header row sits inside that group, and three rows for the other two
                 ' groups. The span is chosen by comparing with the motor label, so renaming that
                 ' label changes the span as well.
-                result.AddCell(split, , , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Center, , If(split = "Κινητήρες", 4, 3), 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.3!, 0.1!, 0.05!, Table.Cell.TextOrientations.Vertical)
+                result.AddCell(split, , , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Center, , If(split = "Κινητήρες", 4, 3), 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.3!, 0.1!, 0.05!, Table.Cell.TextOrientations.VerticalBottomTop)
                 If split = "Κινητήρες" Then result.AddCells(DeddheModificationRequestTables.EquipmentDetailsTableHeaders, , , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Center)
 
                 ' Group i reads rows 3i to 3i+2. For example, other machines (i = 2) use rows 6, 7

@@ -187,7 +187,7 @@ Public Class Deddhe_Request_A
         ' Six columns whose weights sum to 100. The first cell fills column 0 for all three rows.
         Dim tab1 As New Documents.Table(doc.Sections(0).PageNetWidth, {5, 15, 15, 30, 15, 20})
         ' A vertical section label, one column wide and three rows tall.
-        tab1.AddCell("(1) ΣΤΟΙΧΕΙΑ" & vbNewLine & "ΑΙΤΟΥΝΤΟΣ", SmallArial, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 3, 0.01, 0.01, 0.01, 0.02, 0.05, 0.05, 0.05, 0.05, Documents.Table.Cell.TextOrientations.vertical)
+        tab1.AddCell("(1) ΣΤΟΙΧΕΙΑ" & vbNewLine & "ΑΙΤΟΥΝΤΟΣ", SmallArial, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 3, 0.01, 0.01, 0.01, 0.02, 0.05, 0.05, 0.05, 0.05, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
         tab1.AddCell("Ονοματεπώνυμο", Nothing, Nothing, , , 1, 1, 0.01, Nothing, Nothing, Nothing, 0.05, 0.05, 0.05, 0.05)
         tab1.AddCell("ΚΑΤΑΝΑΛΩΤΗ", Nothing, Nothing, , , 1, 1, 0.01, Nothing, Nothing, Nothing, 0.05, 0.05, 0.05, 0.05)
         tab1.AddCell(FormData.GetFieldValue("Ονοματεπώνυμο καταναλωτή", True), Nothing, Nothing, , , 1, 1, 0.01, Nothing, Nothing, Nothing, 0.05, 0.05, 0.05, 0.05)
@@ -219,7 +219,7 @@ Public Class Deddhe_Request_A
         Dim tab2 As New Documents.Table(doc.Sections(0).PageNetWidth, {5, 17, 22, 15, 15, 14, 3, 4, 5})
         ' The row span of 13 must equal the number of rows built below. Adding or removing a row
         ' means changing this number too.
-        tab2.AddCell("(2) ΣΤΟΙΧΕΙΑ ΤΟΥ ΠΡΟΣ ΗΛΕΚΤΡΟΛΟΓΗΣΗ ΑΚΙΝΗΤΟΥ", SmallArial, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 13, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05, Documents.Table.Cell.TextOrientations.vertical)
+        tab2.AddCell("(2) ΣΤΟΙΧΕΙΑ ΤΟΥ ΠΡΟΣ ΗΛΕΚΤΡΟΛΟΓΗΣΗ ΑΚΙΝΗΤΟΥ", SmallArial, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 13, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
 
         tab2.AddCell("Δήμος-Κοινότητα:  " & FormData.GetFieldValue("Δήμος-κοινότητα", True), Nothing, Nothing, , , 2, 1, 0.01, Nothing, Nothing, Nothing, 0.05, 0.05, 0.05, 0.05)
         tab2.AddCell("Συνοικία: " & FormData.GetFieldValue("Συνοικία", True), Nothing, Nothing, , , 2, 1, 0.01, Nothing, Nothing, Nothing, 0.05, 0.05, 0.05, 0.05)

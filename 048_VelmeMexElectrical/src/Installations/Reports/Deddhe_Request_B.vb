@@ -214,15 +214,15 @@ Namespace Installations.Reports
             Doc.Sections(0).ForceEvenPageCount = False
 
 
-            Dim NormalStyle_White As New Style("White", Style.StyleType.TextElements, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Color.White, Color.Black)
-            Dim NormalStyle_Black As New Style("White", Style.StyleType.TextElements, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim NormalStyle_White As New Style("White", Style.StyleType.Custom, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Color.White, Color.Black)
+            Dim NormalStyle_Black As New Style("White", Style.StyleType.Custom, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
 
 
             Doc.Styles.Add(NormalStyle_White)
             Doc.Styles.Add(NormalStyle_Black)
 
-            Dim SmallArialStyle As New Style("SmallArial", Style.StyleType.TextElements, "Arial", 7, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
-            Dim ArialStyle As New Style("ArialNoSpace", Style.StyleType.TextElements, "Arial", 9, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim SmallArialStyle As New Style("SmallArial", Style.StyleType.Custom, "Arial", 7, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim ArialStyle As New Style("ArialNoSpace", Style.StyleType.Custom, "Arial", 9, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
 
             Dim AddrTable = New Table(Doc.Sections(0).PageNetWidth, 100.0F)
 
@@ -261,7 +261,7 @@ Namespace Installations.Reports
             Dim table3 As New Table(Doc.Sections(0).PageNetWidth, 5, 15, 15, 30, 15, 20)
             ' The widths add up to 100. This label spans four rows: consumer, owner, address, and
             ' the "Πληροφορίες από" row. Rows 1 to 3 each add five cells after it.
-            table3.AddCell("(1) ΣΤΟΙΧΕΙΑ" & vbCrLf & "ΑΙΤΟΥΝΤΟΣ", SmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 4, 0.01F, 0.01F, 0.01F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
+            table3.AddCell("(1) ΣΤΟΙΧΕΙΑ" & vbCrLf & "ΑΙΤΟΥΝΤΟΣ", SmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 4, 0.01F, 0.01F, 0.01F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
 
             table3.AddCell("Ονοματεπώνυμο", , , , , 1, 1, 0.01F)
             table3.AddCell("ΚΑΤΑΝΑΛΩΤΗ", , , , , 1, 1, 0.01F)
@@ -288,7 +288,7 @@ Namespace Installations.Reports
 
             Doc.Add(table3)
 
-            Dim ExtraSmallArialStyle As New Style("ExtraSmallArial", Style.StyleType.TextElements, "Arial", 6, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim ExtraSmallArialStyle As New Style("ExtraSmallArial", Style.StyleType.Custom, "Arial", 6, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
 
             Doc.Styles.Add(ExtraSmallArialStyle)
 
@@ -302,7 +302,7 @@ Namespace Installations.Reports
             ' removing one cell shifts every later cell.
             table4.AddCell("(2) ΣΤΟΙΧΕΙΑ ΤΟΥ ΠΡΟΣ ΗΛΕΚΤΡΟΛΟΓΗΣΗ ΑΚΙΝΗΤΟΥ", SmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 13,
                            0.01, 0.01, 0.01, 0.01,
-                           0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
+                           0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
 
             table4.AddCell("Δήμος-Κοινότητα: " & FormData.GetFieldValue("Δήμος-Κοινότητα", True), , , , , 2, 1, 0.01, 0, 0, 0)
             table4.AddCell("Συνοικία: " & FormData.GetFieldValue("Συνοικία", True), , , , , 2, 1, 0.01, 0, 0, 0)
@@ -423,8 +423,8 @@ Namespace Installations.Reports
             ' The rowspan 19 covers the three groups below it: 10 motor rows (one header row and 9
             ' data rows), 5 welding rows and 4 other-machine rows. Change a loop range and this
             ' span, and the group span, must change with it.
-            table5.AddCell("(3) ΣΤΟΙΧΕΙΑ ΣΥΣΚΕΥΩΝ ΚΑΙ ΜΗΧΑΝΗΜΑΤΩΝ", , , , Style.VerticalAlignments.Middle, 1, 19, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
-            table5.AddCell("Κινητήρες", , , , , 1, 10, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
+            table5.AddCell("(3) ΣΤΟΙΧΕΙΑ ΣΥΣΚΕΥΩΝ ΚΑΙ ΜΗΧΑΝΗΜΑΤΩΝ", , , , Style.VerticalAlignments.Middle, 1, 19, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
+            table5.AddCell("Κινητήρες", , , , , 1, 10, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
             ' This header row is numbered "1", so motor data rows run 2 to 10. The loops that
             ' build and read the motor keys must keep that range, and no "_1_Κινητήρες" key
             ' exists.
@@ -453,7 +453,7 @@ Namespace Installations.Reports
 
             ' The rowspan 5 must equal the 1 To 5 loop below and the welding loop in
             ' GetInitialFormData.
-            table5.AddCell("Ηλεκτροσυγκ.", , , , , 1, 5, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
+            table5.AddCell("Ηλεκτροσυγκ.", , , , , 1, 5, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
             For i = 1 To 5
                 table5.AddCell(i.ToString, , , , , 1, 1, 0.02F, 0.02F, 0.02F, 0.02F)
                 table5.AddCell(FormData.GetFieldValue("Είδος Μηχανήματος_" & i.ToString & "_Ηλεκτροσυγκ", True), , , , , 1, 1, 0.02F, 0.02F, 0.02F, 0.02F)
@@ -468,7 +468,7 @@ Namespace Installations.Reports
 
             ' The rowspan 4 must equal the 1 To 4 loop below and the matching loop in
             ' GetInitialFormData.
-            table5.AddCell("Λοιπά Μηχ/τα", , , , , 1, 4, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
+            table5.AddCell("Λοιπά Μηχ/τα", , , , , 1, 4, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
             For i = 1 To 4
                 table5.AddCell(i.ToString, , , , , 1, 1, 0.02F, 0.02F, 0.02F, 0.02F)
                 table5.AddCell(FormData.GetFieldValue("Είδος Μηχανήματος_" & i.ToString & "_Λοιπά Μηχ/τα", True), , , , , 1, 1, 0.02F, 0.02F, 0.02F, 0.02F)
@@ -484,11 +484,11 @@ Namespace Installations.Reports
 
             ' Rows (4) and (5) fall outside the 19-row span, so each row supplies its own first
             ' cell. 1 + 2 + 3 + 5 columns fill all 11.
-            table5.AddCell("(4)", SmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
+            table5.AddCell("(4)", SmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
             table5.AddCell(" ", , , , , 2, 1, 0.02F, 0.02F, 0.02F, 0, 0.05F, 0.05F, 0.05F, 0.05F)
             table5.AddCell("Οι πιο πάνω Ισχείς και μέγιστο Ρεύμα ζεύξης " & FormData.GetFieldValue("μέγιστο Ρεύμα ζεύξης", True) & " Α εγκρίνονται", SmallArialStyle, , Style.HorizontalAlignments.Left, Style.VerticalAlignments.Middle, 3, 1, 0.02F, 0.02F, 0, 0)
             table5.AddCell("Υπογραφή: ...................... Ημερ. ................", SmallArialStyle, , Style.HorizontalAlignments.Left, Style.VerticalAlignments.Middle, 5, 1, 0.02F, 0.02F, 0, 0.02F)
-            table5.AddCell("(5)", SmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Up)
+            table5.AddCell("(5)", SmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.VerticalBottomTop)
             table5.AddCell(" ", , , , , 2, 1, 0.02F, 0.02F, 0.02F, 0, 0.05F, 0.05F, 0.05F, 0.05F)
             table5.AddCell("Το μέγιστο Ρεύμα ζεύξης μετρήθηκε " & FormData.GetFieldValue("Ρεύμα ζεύξης που μετρήθηκε", True) & " Α ", SmallArialStyle, , Style.HorizontalAlignments.Left, Style.VerticalAlignments.Middle, 3, 1, 0.02F, 0.02F, 0, 0)
             table5.AddCell("Υπογραφή: ...................... Ημερ. ................", SmallArialStyle, , Style.HorizontalAlignments.Left, Style.VerticalAlignments.Middle, 5, 1, 0.02F, 0.02F, 0, 0.02F)

@@ -87,16 +87,16 @@ Namespace Installations.Reports
             Doc.Sections(0).ForceEvenPageCount = False
 
             'Styles
-            Dim StyleWhite As New Documents.Style("White", Style.StyleType.User, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, System.Drawing.Color.White, System.Drawing.Color.Black)
-            Dim StyleWhiteClear As New Documents.Style("White", Style.StyleType.User, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim StyleWhite As New Documents.Style("White", Style.StyleType.Custom, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, System.Drawing.Color.White, System.Drawing.Color.Black)
+            Dim StyleWhiteClear As New Documents.Style("White", Style.StyleType.Custom, "Segoe UI", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
             Doc.Styles.Add(StyleWhite)
             Doc.Styles.Add(StyleWhiteClear)
 
-            Dim aSmallArial As New Documents.Style("aSmallArial", Style.StyleType.User, "Arial", 8, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
-            Dim aLargeArial As New Documents.Style("aLargeArial", Style.StyleType.User, "Arial", 13, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim aSmallArial As New Documents.Style("aSmallArial", Style.StyleType.Custom, "Arial", 8, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim aLargeArial As New Documents.Style("aLargeArial", Style.StyleType.Custom, "Arial", 13, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
 
-            Dim aMediumArial As New Documents.Style("aMediumArial", Style.StyleType.User, "Arial", 12, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
-            Dim aArialNoSpace As New Documents.Style("ArialNoSpace", Style.StyleType.User, "Arial", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim aMediumArial As New Documents.Style("aMediumArial", Style.StyleType.Custom, "Arial", 12, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+            Dim aArialNoSpace As New Documents.Style("ArialNoSpace", Style.StyleType.Custom, "Arial", 10, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
 
             ' Column widths in every table here add up to 100, so they are split across the full
             ' net page width.

@@ -104,17 +104,17 @@ Namespace Installations.Reports
             MyDoc.Sections(0).MarginBottom = 1.3
             MyDoc.Sections(0).ForceEvenPageCount = False
 
-            Dim BaseStyle As New Documents.Style("White", Documents.Style.StyleType.Border, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Drawing.Color.White, Drawing.Color.Black)
-            Dim WhiteBorderStyle As New Documents.Style("White", Documents.Style.StyleType.Border, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
+            Dim BaseStyle As New Documents.Style("White", Documents.Style.StyleType.Custom, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Drawing.Color.White, Drawing.Color.Black)
+            Dim WhiteBorderStyle As New Documents.Style("White", Documents.Style.StyleType.Custom, "Segoe UI", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
             MyDoc.Styles.Add(BaseStyle)
             MyDoc.Styles.Add(WhiteBorderStyle)
 
-            Dim aSmallArial As New Documents.Style("aSmallArial", Documents.Style.StyleType.Border, "Arial", 8, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
-            Dim aLargeArial As New Documents.Style("aLargeArial", Documents.Style.StyleType.Border, "Arial", 13, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
-            Dim aMediumArial As New Documents.Style("aMediumArial", Documents.Style.StyleType.Border, "Arial", 11, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
-            Dim aMediumArialBold As New Documents.Style("aMediumArialBold", Documents.Style.StyleType.Border, "Arial", 11, Style.HorizontalAlignments.Center, True, False, False, 0, 0, Color.Empty, Color.Empty)
+            Dim aSmallArial As New Documents.Style("aSmallArial", Documents.Style.StyleType.Custom, "Arial", 8, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
+            Dim aLargeArial As New Documents.Style("aLargeArial", Documents.Style.StyleType.Custom, "Arial", 13, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
+            Dim aMediumArial As New Documents.Style("aMediumArial", Documents.Style.StyleType.Custom, "Arial", 11, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
+            Dim aMediumArialBold As New Documents.Style("aMediumArialBold", Documents.Style.StyleType.Custom, "Arial", 11, Style.HorizontalAlignments.Center, True, False, False, 0, 0, Color.Empty, Color.Empty)
 
-            Dim ArialNoSpace As New Documents.Style("ArialNoSpace", Documents.Style.StyleType.Border, "Arial", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
+            Dim ArialNoSpace As New Documents.Style("ArialNoSpace", Documents.Style.StyleType.Custom, "Arial", 10, Style.HorizontalAlignments.Center, False, False, False, 0, 0, Color.Empty, Color.Empty)
 
             'Επικεφαλίδα
             Dim T As New VelmeMex.Documents.Table(MyDoc.Sections(0).PageNetWidth, 100)

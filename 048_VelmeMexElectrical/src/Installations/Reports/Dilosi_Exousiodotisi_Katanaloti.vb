@@ -90,15 +90,15 @@ Namespace Installations.Reports
             doc.Sections(0).MarginBottom = 0.5
             doc.Sections(0).ForceEvenPageCount = False
 
-            Dim WhiteStyleItalics As New Documents.Style("White", Documents.Style.StyleType.InLineSpan, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Centered, False, False, False, 0, 0, System.Drawing.Color.White, System.Drawing.Color.Black)
+            Dim WhiteStyleItalics As New Documents.Style("White", Documents.Style.StyleType.Custom, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Centered, False, False, False, 0, 0, System.Drawing.Color.White, System.Drawing.Color.Black)
 
-            Dim WhiteStyle As New Style("White", Documents.Style.StyleType.InLineSpan, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Centered, False)
+            Dim WhiteStyle As New Style("White", Documents.Style.StyleType.Custom, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Centered, False)
             doc.Styles.Add(WhiteStyleItalics)
             doc.Styles.Add(WhiteStyle)
 
-            Dim SmallArialStyle As New Documents.Style("SmallArial", Documents.Style.StyleType.InLineSpan, "Arial", 7, Documents.Style.HorizontalAlignments.Centered, False)
-            Dim ArialNoSpaceStyle As New Documents.Style("ArialNoSpace", Documents.Style.StyleType.InLineSpan, "Arial", 9, Documents.Style.HorizontalAlignments.Centered, False)
-            Dim LargeArialStyle As New Documents.Style("LargeArial", Documents.Style.StyleType.InLineSpan, "Arial", 11, Documents.Style.HorizontalAlignments.Centered, False)
+            Dim SmallArialStyle As New Documents.Style("SmallArial", Documents.Style.StyleType.Custom, "Arial", 7, Documents.Style.HorizontalAlignments.Centered, False)
+            Dim ArialNoSpaceStyle As New Documents.Style("ArialNoSpace", Documents.Style.StyleType.Custom, "Arial", 9, Documents.Style.HorizontalAlignments.Centered, False)
+            Dim LargeArialStyle As New Documents.Style("LargeArial", Documents.Style.StyleType.Custom, "Arial", 11, Documents.Style.HorizontalAlignments.Centered, False)
             doc.Styles.Add(SmallArialStyle)
             doc.Styles.Add(ArialNoSpaceStyle)
             doc.Styles.Add(LargeArialStyle)
@@ -119,12 +119,12 @@ Namespace Installations.Reports
             ' The title spans both columns, and its four trailing zero arguments are margins set
             ' to 0.
             FirstTable.AddCell("<b>ΔΗΛΩΣΗ - ΕΞΟΥΣΙΟΔΟΤΗΣΗ ΚΑΤΑΝΑΛΩΤΗ</b>", LargeArialStyle, , Documents.Style.HorizontalAlignments.Right, , 2, , , , , , 0, 0, 0, 0)
-            FirstTable.AddCell(" ", , columnSpan:=2, contentMarginBottom:=0.05F)
-            FirstTable.AddCell("<b>Προς τον</b>", , columnSpan:=2, contentMarginBottom:=0.05F)
-            FirstTable.AddCell("ΔΕΔΔΗΕ", contentMarginBottom:=0.05F)
-            FirstTable.AddCell("Πόλη / Χωριό" & FormData.GetFieldValue("Πόλη/χωριό", True), contentMarginBottom:=0.05F)
-            FirstTable.AddCell("Περιοχή " & FormData.GetFieldValue("Περιοχή", True), contentMarginBottom:=0.05F)
-            FirstTable.AddCell("Αριθ. Επισκ." & FormData.GetFieldValue("Αριθ.Επισκ.", True), contentMarginBottom:=0.05F)
+            FirstTable.AddCell(" ", , colspan:=2, nPaddingBottom:=0.05F)
+            FirstTable.AddCell("<b>Προς τον</b>", , colspan:=2, nPaddingBottom:=0.05F)
+            FirstTable.AddCell("ΔΕΔΔΗΕ", nPaddingBottom:=0.05F)
+            FirstTable.AddCell("Πόλη / Χωριό" & FormData.GetFieldValue("Πόλη/χωριό", True), nPaddingBottom:=0.05F)
+            FirstTable.AddCell("Περιοχή " & FormData.GetFieldValue("Περιοχή", True), nPaddingBottom:=0.05F)
+            FirstTable.AddCell("Αριθ. Επισκ." & FormData.GetFieldValue("Αριθ.Επισκ.", True), nPaddingBottom:=0.05F)
 
             FirstTable.ClearBorders()
             doc.Add(FirstTable)
@@ -195,7 +195,7 @@ Namespace Installations.Reports
             FinalTable2.AddCell("Κατηγορία " & FormData.GetFieldValue("Κατηγορία άδειας"), ArialNoSpaceStyle)
             FinalTable2.AddCell("Ειδικότητα :  " & FormData.GetFieldValue("Ειδικότητα"), ArialNoSpaceStyle)
             FinalTable2.AddCell("Αριθμός :  " & FormData.GetFieldValue("Αριθμός άδειας") & " / " & FormData.GetFieldValue("Ημερομηνία έκδοσης άδειας"), ArialNoSpaceStyle)
-            FinalTable2.AddCell(" ", ArialNoSpaceStyle, columnSpan:=2)
+            FinalTable2.AddCell(" ", ArialNoSpaceStyle, colspan:=2)
             FinalTable2.AddCell("(χρονολ. έκδοσης)", ArialNoSpaceStyle, , Documents.Style.HorizontalAlignments.Right)
 
             FinalTable2.ClearBorders()

@@ -39,7 +39,7 @@ Namespace Installations.Reports
             ' spacer or table.
             Content.Clear() : InitializeHeaderFooter()
 
-            Content.Add(New Paragraph("Υλικά ΥΔΚΕ", _Doc.GetStyle(Style.StyleType.Header1)))
+            Content.Add(New Paragraph("Υλικά ΥΔΚΕ", _Doc.GetStyle(Style.StyleType.Heading1)))
             ' A single space, not an empty string, so the spacer paragraph still takes up a line.
             Content.Add(New Paragraph(" ", _Doc.GetStyle("Plain")))
             ' Two columns at 20% and 80% of the printable width: image on the left, name on the
@@ -95,7 +95,7 @@ Namespace Installations.Reports
             ' Same rules as the material list: clear first so a repeated fill adds nothing twice.
             Content.Clear() : InitializeHeaderFooter()
 
-            Content.Add(New Paragraph("Προσωπικό ΥΔΚΕ", _Doc.GetStyle(Style.StyleType.Header1)))
+            Content.Add(New Paragraph("Προσωπικό ΥΔΚΕ", _Doc.GetStyle(Style.StyleType.Heading1)))
             Content.Add(New Paragraph(" ", _Doc.GetStyle("Plain")))
             Dim oTable As New Table(PageNetWidth, {20, 80}) With {.Cell_ActiveStyle = _Doc.GetStyle("Plain"), .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center}
             Dim YDKE_Personnel As New Libraries.YDKEPersonnel

@@ -203,7 +203,7 @@ Namespace Installations.Reports
         Private Function GetTitle(currentPage As Integer, totalPages As Integer) As Table
             Dim titleTable As New Table(PageNetWidth, {33.3, 33.3, 33.4})
 
-            titleTable.AddCell(GetFirstPageTitle(currentPage, totalPages), HorizontalAlignments:=-1, VerticalAlignment:=Style.VerticalAlignments.Middle, ColumnSpan:=3).Border = 0
+            titleTable.AddCell(GetFirstPageTitle(currentPage, totalPages), aHorizontalAlignment:=-1, aVerticalAlignment:=Style.VerticalAlignments.Middle, colspan:=3).Border = 0
 
             AddCustomersDetails(titleTable)
             AddElectricianDetails(titleTable)
@@ -231,8 +231,8 @@ Namespace Installations.Reports
         Private Function GetFirstPageTitle(currentPage As Integer, totalPages As Integer) As Table
             Dim firstPageTitle As New Table(PageNetWidth, {80, 20}) ' 100
             With firstPageTitle
-                .AddCell($"<b>{Title}</b>", Arial12, VerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
-                .AddCell($"Σελίδα <b><i>{currentPage}</i></b> από <b><i>{totalPages}</i></b>", Arial9, HorizontalAlignments:=Style.HorizontalAlignments.Right, VerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
+                .AddCell($"<b>{Title}</b>", Arial12, aVerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
+                .AddCell($"Σελίδα <b><i>{currentPage}</i></b> από <b><i>{totalPages}</i></b>", Arial9, aHorizontalAlignment:=Style.HorizontalAlignments.Right, aVerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
                 .ClearBorders()
             End With
             Return firstPageTitle
@@ -262,41 +262,41 @@ Namespace Installations.Reports
         ''' </summary>
         Private Sub AddTitleRow(table As Table, cell1 As String, cell2 As String, cell3 As String, Optional borderBottom As Single = 0.02, Optional borderTop As Single = 0.02)
             table.AddCell(cell1,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=1,
-                          RowSpan:=1,
-                          borderWidth_Top:=borderTop,
-                          borderWidth_Bottom:=borderBottom,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=1,
+                          rowspan:=1,
+                          nBorderTop:=borderTop,
+                          nBorderBottom:=borderBottom,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
             table.AddCell(cell2,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=1,
-                          RowSpan:=1,
-                          borderWidth_Top:=borderTop,
-                          borderWidth_Bottom:=borderBottom,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=1,
+                          rowspan:=1,
+                          nBorderTop:=borderTop,
+                          nBorderBottom:=borderBottom,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
             table.AddCell(cell3,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=1,
-                          RowSpan:=1,
-                          borderWidth_Top:=borderTop,
-                          borderWidth_Bottom:=borderBottom,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=1,
+                          rowspan:=1,
+                          nBorderTop:=borderTop,
+                          nBorderBottom:=borderBottom,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
         End Sub
 
         Private Function GetMainPageRoomsAndSymbolsTable(roomGroup As List(Of Room), isFirstPage As Boolean, isMainPage As Boolean) As Table
@@ -308,18 +308,17 @@ Namespace Installations.Reports
             ' two rows high) make row 0, and the Αριθμός cell is the only new cell in row 1. The
             ' order of these calls decides the columns.
             roomAndSymbolsTable.AddCell($" {vbNewLine}Χώρος/τμήμα{vbNewLine}εγκατάστασης{vbNewLine} ",
-                                        HorizontalAlignments:=Style.HorizontalAlignments.Right,
-                                        VerticalAlignment:=Style.VerticalAlignments.Middle,
-                                        ColumnSpan:=3,
-                                        RowSpan:=1,
-                                        borderWidth_Top:=0.02,
-                                        borderWidth_Bottom:=0,
-                                        Border_left:=0.02,
-                                        Border_right:=0.02,
-                                        PaddingWidth_left:=0.05,
-                                        PaddingWidth_right:=0.05,
-                                        PaddingWidth_bottom:=0.1,
-                                        FontHeight:=1.5)
+                                        aHorizontalAlignment:=Style.HorizontalAlignments.Right,
+                                        aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                                        colspan:=3,
+                                        rowspan:=1,
+                                        nBorderTop:=0.02,
+                                        nBorderBottom:=0,
+                                        nBorderLeft:=0.02,
+                                        nBorderRight:=0.02,
+                                        nPaddingLeft:=0.05,
+                                        nPaddingRight:=0.05,
+                                        nPaddingBottom:=0.1)
             ' Set after the first header cell so the room cells, the total cells and later cells
             ' without their own alignment are centred.
             roomAndSymbolsTable.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
@@ -329,19 +328,18 @@ Namespace Installations.Reports
             AddTotalSubTotalsCells(roomAndSymbolsTable)
 
             roomAndSymbolsTable.AddCell($" {vbNewLine}Αριθμός ηλεκτ.{vbNewLine}συσκευών & ηλ.{vbNewLine}εξοπλισμού,μηχανημάτων ",
-                                        HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                                        VerticalAlignment:=Style.VerticalAlignments.Middle,
-                                        ColumnSpan:=3,
-                                        RowSpan:=1,
-                                        borderWidth_Top:=0.02,
-                                        borderWidth_Bottom:=0.02,
-                                        Border_left:=0.02,
-                                        Border_right:=0.02,
-                                        PaddingWidth_left:=0.05,
-                                        PaddingWidth_right:=0.05,
-                                        PaddingWidth_top:=0.1,
-                                        PaddingWidth_bottom:=0.05,
-                                        FontHeight:=1.5)
+                                        aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                                        aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                                        colspan:=3,
+                                        rowspan:=1,
+                                        nBorderTop:=0.02,
+                                        nBorderBottom:=0.02,
+                                        nBorderLeft:=0.02,
+                                        nBorderRight:=0.02,
+                                        nPaddingLeft:=0.05,
+                                        nPaddingRight:=0.05,
+                                        nPaddingTop:=0.1,
+                                        nPaddingBottom:=0.05)
 
             AddMainPageSymbolsTable(roomAndSymbolsTable, roomGroup, isFirstPage)
 
@@ -354,13 +352,13 @@ Namespace Installations.Reports
             roomAndSymbolsTable.Cell_ActiveStyle = Arial7
 
             roomAndSymbolsTable.AddCell($" {vbNewLine}Χώρος/τμήμα{vbNewLine}εγκατάστασης{vbNewLine} ",
-                                        HorizontalAlignments:=Style.HorizontalAlignments.Right,
-                                        VerticalAlignment:=Style.VerticalAlignments.Middle,
-                                        ColumnSpan:=3, RowSpan:=1,
-                                        borderWidth_Top:=0.02,
-                                        borderWidth_Bottom:=0,
-                                        Border_left:=0.02, Border_right:=0.02,
-                                        PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_bottom:=0.1, FontHeight:=1.5)
+                                        aHorizontalAlignment:=Style.HorizontalAlignments.Right,
+                                        aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                                        colspan:=3, rowspan:=1,
+                                        nBorderTop:=0.02,
+                                        nBorderBottom:=0,
+                                        nBorderLeft:=0.02, nBorderRight:=0.02,
+                                        nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.1)
             roomAndSymbolsTable.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
 
             AddRoomsCells(roomAndSymbolsTable, roomGroup)
@@ -368,14 +366,14 @@ Namespace Installations.Reports
             AddTotalSubTotalsCells(roomAndSymbolsTable)
 
             roomAndSymbolsTable.AddCell($" {vbNewLine}Αριθμός ηλεκτ.{vbNewLine}συσκευών & ηλ.{vbNewLine}εξοπλισμού,μηχανημάτων ",
-                                        HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                                        VerticalAlignment:=Style.VerticalAlignments.Middle,
-                                        ColumnSpan:=3, RowSpan:=1,
-                                        borderWidth_Top:=0.02,
-                                        borderWidth_Bottom:=0.02,
-                                        Border_left:=0.02, Border_right:=0.02,
-                                        PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_top:=0.1,
-                                        PaddingWidth_bottom:=0.05, FontHeight:=1.5)
+                                        aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                                        aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                                        colspan:=3, rowspan:=1,
+                                        nBorderTop:=0.02,
+                                        nBorderBottom:=0.02,
+                                        nBorderLeft:=0.02, nBorderRight:=0.02,
+                                        nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingTop:=0.1,
+                                        nPaddingBottom:=0.05)
 
             AddExtraSymbolsPageTable(extraSymbolNames, roomAndSymbolsTable, roomGroup)
 
@@ -388,36 +386,35 @@ Namespace Installations.Reports
             For i As Integer = 0 To 16
                 Dim roomName As String = If(i < roomGroup.Count, roomGroup(i).Name, " - ")
                 table.AddCell($"<i>{roomName}</i>",
-                              VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                              ColumnSpan:=1, RowSpan:=2,
-                              Border_left:=0.02, Border_right:=0.02,
-                              PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_bottom:=0.05,
-                              Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated,
-                              FontHeight:=1.5).HeightForVerticalText = 2.5
+                              aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                              colspan:=1, rowspan:=2,
+                              nBorderLeft:=0.02, nBorderRight:=0.02,
+                              nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.05,
+                              nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom).HeightForVerticalText = 2.5
             Next
         End Sub
 
         Private Sub AddTotalSubTotalsCells(table As Table)
             table.AddCell("Σύνολο",
-                          VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                          ColumnSpan:=1, RowSpan:=2,
-                          Border_left:=0.02, Border_right:=0.02,
-                          PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_bottom:=0.05,
-                          Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated).HeightForVerticalText = 2.5
+                          aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                          colspan:=1, rowspan:=2,
+                          nBorderLeft:=0.02, nBorderRight:=0.02,
+                          nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.05,
+                          nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom).HeightForVerticalText = 2.5
 
             table.AddCell($"Ισχύς φωτισμού & {vbNewLine}ηλ.συσκευών (kW)",
-                          VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                          ColumnSpan:=1, RowSpan:=2,
-                          Border_left:=0.02, Border_right:=0.02,
-                          PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_bottom:=0.05,
-                          Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated).HeightForVerticalText = 2.5
+                          aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                          colspan:=1, rowspan:=2,
+                          nBorderLeft:=0.02, nBorderRight:=0.02,
+                          nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.05,
+                          nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom).HeightForVerticalText = 2.5
 
             table.AddCell($"Ισχύς ηλεκτρικών{vbNewLine}μηχανημάτων (kW)",
-                          VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                          ColumnSpan:=1, RowSpan:=2,
-                          Border_left:=0.02, Border_right:=0.02,
-                          PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_bottom:=0.05,
-                          Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated).HeightForVerticalText = 2.5
+                          aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                          colspan:=1, rowspan:=2,
+                          nBorderLeft:=0.02, nBorderRight:=0.02,
+                          nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.05,
+                          nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom).HeightForVerticalText = 2.5
         End Sub
 
         Private Sub AddMainPageSymbolsTable(table As Table, roomGroup As List(Of Room), isFirstPage As Boolean)
@@ -458,27 +455,27 @@ Namespace Installations.Reports
 
             table.AddCell("Ηλεκτρικός εξοπλισμός",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                          ColumnSpan:=1,
-                          RowSpan:=noOfCells,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05,
-                          Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                          colspan:=1,
+                          rowspan:=noOfCells,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05,
+                          nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom)
             table.AddCell($"Πίνακας διανομής{vbNewLine} ",
-                         VerticalAlignment:=Style.VerticalAlignments.Middle,
-                         ColumnSpan:=2, RowSpan:=1,
-                         borderWidth_Top:=0.02,
-                         borderWidth_Bottom:=0.02,
-                         Border_left:=0.02, Border_right:=0.02,
-                         PaddingWidth_left:=0, PaddingWidth_right:=0,
-                         PaddingWidth_top:=0.05, PaddingWidth_bottom:=0.05)
+                         aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                         colspan:=2, rowspan:=1,
+                         nBorderTop:=0.02,
+                         nBorderBottom:=0.02,
+                         nBorderLeft:=0.02, nBorderRight:=0.02,
+                         nPaddingLeft:=0, nPaddingRight:=0,
+                         nPaddingTop:=0.05, nPaddingBottom:=0.05)
 
             ' Nineteen cells cover the 17 rooms, the count and the lighting kW; the machinery
             ' column is taken by the next cell.
@@ -487,11 +484,11 @@ Namespace Installations.Reports
             ' One blank cell spans the machinery column of all 14 electrical-equipment rows, which
             ' is why those rows take only 19 empty cells.
             table.AddCell("",
-                       VerticalAlignment:=Style.VerticalAlignments.Middle,
-                       ColumnSpan:=1, RowSpan:=14,
-                       borderWidth_Top:=0.02, borderWidth_Bottom:=0.02,
-                       Border_left:=0.02, Border_right:=0.02,
-                       PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_top:=0.05, PaddingWidth_bottom:=0.05)
+                       aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                       colspan:=1, rowspan:=14,
+                       nBorderTop:=0.02, nBorderBottom:=0.02,
+                       nBorderLeft:=0.02, nBorderRight:=0.02,
+                       nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingTop:=0.05, nPaddingBottom:=0.05)
 
             ' With column 0 and the last column already held by spanning cells, a name span of 2
             ' plus 19 empty cells fills the remaining 21.
@@ -508,12 +505,12 @@ Namespace Installations.Reports
             ' Spans the three socket rows, so the rows below use a name span of 1 to keep the
             ' total at 23.
             table.AddCell($"Πρίζα{vbNewLine}σούκο",
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=1, RowSpan:=3,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02, Border_right:=0.02,
-                          PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_top:=0.05, PaddingWidth_bottom:=0.05)
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=1, rowspan:=3,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02, nBorderRight:=0.02,
+                          nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingTop:=0.05, nPaddingBottom:=0.05)
 
             AddSymbolRow(table, $"μονή{vbNewLine}", 1, 19)
             AddSymbolRow(table, $"διπλή{vbNewLine} ", 1, 19)
@@ -529,19 +526,19 @@ Namespace Installations.Reports
 
             table.AddCell($"Σταθερές ηλεκτρικές συσκευές και {vbNewLine}ηλ. μηχανήματα",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                          ColumnSpan:=1,
-                          RowSpan:=noOfCells,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05,
-                          Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated).HeightForVerticalText = 5
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                          colspan:=1,
+                          rowspan:=noOfCells,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05,
+                          nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom).HeightForVerticalText = 5
 
             ' Here only column 0 is held by the label, so a name span of 2 plus 20 empty cells
             ' fill the row, the extra one being the machinery column.
@@ -562,19 +559,19 @@ Namespace Installations.Reports
             Dim noOfCells As Integer = 3
             table.AddCell($"Φωτιστικα",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                          ColumnSpan:=1,
-                          RowSpan:=noOfCells,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05,
-                          Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                          colspan:=1,
+                          rowspan:=noOfCells,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05,
+                          nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom)
 
             AddSymbolRow(table, $"Απλό{vbNewLine}", 2, 20)
             AddSymbolRow(table, $" {vbNewLine} ", 2, 20)
@@ -718,91 +715,91 @@ Namespace Installations.Reports
             table.AddCell($" Η ονομαστική ισχύς μονοφασικού ρευματοδότη συνιστάται κατ' ελάχιστον 0,2 kW. {vbNewLine}" _
                        & " Συντελεστής ετεροχρονισμού για όλη την εγκατάσταση δεν υπολογίζεται.",
                           Arial7,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                          VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                          ColumnSpan:=11,
-                          RowSpan:=2,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                          aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                          colspan:=11,
+                          rowspan:=2,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($" Συνολική εγκατεστημένη ισχύς (kW) κατηγορίας φορτίων",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=10,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=10,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($"{FirstPageTotalKwsLighting:N2}",
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=1,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=1,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($"{FirstPageTotalKwsMachineries:N2}",
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=1,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=1,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($"<b> Συνολική εγκατεστημένη ισχύς (kW) εγκατάστασης</b>",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=10,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=10,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($"<b>{FirstPageTotalKws:N2}</b>",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=2,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=2,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
         End Sub
 
         Private Function GetChecksTable() As Table
@@ -812,32 +809,32 @@ Namespace Installations.Reports
 
             checkTable.AddCell(" Η ΕΗΕ παραδίδεται έτοιμη προς χρήση σύμφωνα με την παρούσα καταγραφή" & vbNewLine _
                                & " των στοιχείων της " & CheckBox(_reportsData.HandoverReadyToBeUsed),
-                               HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                               VerticalAlignment:=Style.VerticalAlignments.Middle,
-                               ColumnSpan:=1,
-                               RowSpan:=1,
-                               borderWidth_Top:=0.02,
-                               borderWidth_Bottom:=0.02,
-                               Border_left:=0.02,
-                               Border_right:=0.02,
-                               PaddingWidth_left:=0.05,
-                               PaddingWidth_right:=0.05,
-                               PaddingWidth_top:=0.05,
-                               PaddingWidth_bottom:=0.05)
+                               aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                               aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                               colspan:=1,
+                               rowspan:=1,
+                               nBorderTop:=0.02,
+                               nBorderBottom:=0.02,
+                               nBorderLeft:=0.02,
+                               nBorderRight:=0.02,
+                               nPaddingLeft:=0.05,
+                               nPaddingRight:=0.05,
+                               nPaddingTop:=0.05,
+                               nPaddingBottom:=0.05)
 
             checkTable.AddCell(" Παράδοση πρόσθετης τεκμηρίωσης (π.χ. φωτογραφίες, οδηγίες, κλπ.) " & CheckBox(_reportsData.HandoverDrawings),
-                               HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                               VerticalAlignment:=Style.VerticalAlignments.Middle,
-                               ColumnSpan:=1,
-                               RowSpan:=1,
-                               borderWidth_Top:=0.02,
-                               borderWidth_Bottom:=0.02,
-                               Border_left:=0.02,
-                               Border_right:=0.02,
-                               PaddingWidth_left:=0.05,
-                               PaddingWidth_right:=0.05,
-                               PaddingWidth_top:=0.05,
-                               PaddingWidth_bottom:=0.05)
+                               aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                               aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                               colspan:=1,
+                               rowspan:=1,
+                               nBorderTop:=0.02,
+                               nBorderBottom:=0.02,
+                               nBorderLeft:=0.02,
+                               nBorderRight:=0.02,
+                               nPaddingLeft:=0.05,
+                               nPaddingRight:=0.05,
+                               nPaddingTop:=0.05,
+                               nPaddingBottom:=0.05)
 
             Return checkTable
         End Function
@@ -957,8 +954,8 @@ Namespace Installations.Reports
             ' the page number shows.
             Dim firstPageTitle As New Table(PageNetWidth, {80, 20})
             With firstPageTitle
-                .AddCell("", Arial12, VerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
-                .AddCell($"Σελίδα <b><i>{currentPage}</i></b> από <b><i>{totalPages}</i></b>", Arial9, HorizontalAlignments:=Style.HorizontalAlignments.Right, VerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
+                .AddCell("", Arial12, aVerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
+                .AddCell($"Σελίδα <b><i>{currentPage}</i></b> από <b><i>{totalPages}</i></b>", Arial9, aHorizontalAlignment:=Style.HorizontalAlignments.Right, aVerticalAlignment:=Style.VerticalAlignments.Middle).Border = 0
                 .ClearBorders()
             End With
             Return firstPageTitle
@@ -974,19 +971,19 @@ Namespace Installations.Reports
             ' which is why the extra pages use {2}.
             table.AddCell("",
                            Arial8,
-                           HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                           VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                           ColumnSpan:=1,
-                           RowSpan:=noOfSymbolRows,
-                           borderWidth_Top:=0.02,
-                           borderWidth_Bottom:=0.02,
-                           Border_left:=0.02,
-                           Border_right:=0.02,
-                           PaddingWidth_left:=0.05,
-                           PaddingWidth_right:=0.05,
-                           PaddingWidth_top:=0.05,
-                           PaddingWidth_bottom:=0.05,
-                           Orientation:=Table.Cell.TextOrientations.Vertical180UpsideDownRotated)
+                           aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                           aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                           colspan:=1,
+                           rowspan:=noOfSymbolRows,
+                           nBorderTop:=0.02,
+                           nBorderBottom:=0.02,
+                           nBorderLeft:=0.02,
+                           nBorderRight:=0.02,
+                           nPaddingLeft:=0.05,
+                           nPaddingRight:=0.05,
+                           nPaddingTop:=0.05,
+                           nPaddingBottom:=0.05,
+                           nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom)
 
             For i = 1 To noOfSymbolRows
                 AddSymbolRow(table, $"{vbNewLine}", 2, 20)
@@ -1147,86 +1144,86 @@ Namespace Installations.Reports
             table.AddCell(" Η ονομαστική ισχύς μονοφασικού ρευματοδότη συνιστάται κατ' ελάχιστον 0,2 kW. Συντελεστής" _
                         & " ετεροχρονισμού για όλη την εγκατάσταση δεν υπολογίζεται.",
                         Arial7,
-                        HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                        VerticalAlignment:=Style.VerticalAlignments.Bottom,
-                        ColumnSpan:=7,
-                        RowSpan:=2,
-                        borderWidth_Top:=0.02,
-                        borderWidth_Bottom:=0.02,
-                        Border_left:=0.02,
-                        Border_right:=0.02,
-                        PaddingWidth_left:=0.05,
-                        PaddingWidth_right:=0.05,
-                        PaddingWidth_top:=0.05,
-                        PaddingWidth_bottom:=0.05)
+                        aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                        aVerticalAlignment:=Style.VerticalAlignments.Bottom,
+                        colspan:=7,
+                        rowspan:=2,
+                        nBorderTop:=0.02,
+                        nBorderBottom:=0.02,
+                        nBorderLeft:=0.02,
+                        nBorderRight:=0.02,
+                        nPaddingLeft:=0.05,
+                        nPaddingRight:=0.05,
+                        nPaddingTop:=0.05,
+                        nPaddingBottom:=0.05)
 
             table.AddCell($" Συνολική εγκατεστημένη ισχύς (kW) κατηγορίας φορτίων (μερικό άθροισμα σελίδας)",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=14,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=14,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($"{totalKwsLighting:N2}",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=1,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=1,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($"{totalKwsMachineries:N2}",
                          Arial8,
-                         HorizontalAlignments:=Style.HorizontalAlignments.Center, VerticalAlignment:=Style.VerticalAlignments.Middle,
-                         ColumnSpan:=1, RowSpan:=1,
-                         borderWidth_Top:=0.02, borderWidth_Bottom:=0.02,
-                         Border_left:=0.02, Border_right:=0.02,
-                         PaddingWidth_left:=0.05, PaddingWidth_right:=0.05, PaddingWidth_top:=0.05, PaddingWidth_bottom:=0.05)
+                         aHorizontalAlignment:=Style.HorizontalAlignments.Center, aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                         colspan:=1, rowspan:=1,
+                         nBorderTop:=0.02, nBorderBottom:=0.02,
+                         nBorderLeft:=0.02, nBorderRight:=0.02,
+                         nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingTop:=0.05, nPaddingBottom:=0.05)
 
             table.AddCell(" Συνολική εγκατεστημένη ισχύς (kW) εγκατάστασης (μερικό άθροισμα σελίδας)",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Left,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=14,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Left,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=14,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
 
             table.AddCell($"<b>{totalKwsLighting + totalKwsMachineries:N2}</b>",
                           Arial8,
-                          HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=2,
-                          RowSpan:=1,
-                          borderWidth_Top:=0.02,
-                          borderWidth_Bottom:=0.02,
-                          Border_left:=0.02,
-                          Border_right:=0.02,
-                          PaddingWidth_left:=0.05,
-                          PaddingWidth_right:=0.05,
-                          PaddingWidth_top:=0.05,
-                          PaddingWidth_bottom:=0.05)
+                          aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=2,
+                          rowspan:=1,
+                          nBorderTop:=0.02,
+                          nBorderBottom:=0.02,
+                          nBorderLeft:=0.02,
+                          nBorderRight:=0.02,
+                          nPaddingLeft:=0.05,
+                          nPaddingRight:=0.05,
+                          nPaddingTop:=0.05,
+                          nPaddingBottom:=0.05)
         End Sub
 
         Private ReadOnly Property FirstPageTotalKwsLighting As Double
@@ -1267,12 +1264,12 @@ Namespace Installations.Reports
             ' The trailing space added here is what makes an extra-page placeholder read vbNewLine
             ' followed by a space.
             table.AddCell($"{name} ",
-                          VerticalAlignment:=Style.VerticalAlignments.Middle,
-                          ColumnSpan:=columnSpan, RowSpan:=1,
-                          borderWidth_Top:=0.02, borderWidth_Bottom:=0.02,
-                          Border_left:=0.02, Border_right:=0.02,
-                          PaddingWidth_left:=0, PaddingWidth_right:=0,
-                          PaddingWidth_top:=0.05, PaddingWidth_bottom:=0.05)
+                          aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                          colspan:=columnSpan, rowspan:=1,
+                          nBorderTop:=0.02, nBorderBottom:=0.02,
+                          nBorderLeft:=0.02, nBorderRight:=0.02,
+                          nPaddingLeft:=0, nPaddingRight:=0,
+                          nPaddingTop:=0.05, nPaddingBottom:=0.05)
 
             AddEmptyCells(table, noOfEmptyCells)
         End Sub
@@ -1282,18 +1279,18 @@ Namespace Installations.Reports
             ' rows.
             For i = 1 To noOfCells
                 table.AddCell("",
-                           HorizontalAlignments:=Style.HorizontalAlignments.Center,
-                           VerticalAlignment:=Style.VerticalAlignments.Middle,
-                           ColumnSpan:=1,
-                           RowSpan:=1,
-                           borderWidth_Top:=0.02,
-                           borderWidth_Bottom:=0.02,
-                           Border_left:=0.02,
-                           Border_right:=0.02,
-                           PaddingWidth_left:=0.05,
-                           PaddingWidth_right:=0.05,
-                           PaddingWidth_top:=0.05,
-                           PaddingWidth_bottom:=0.05).FixedHeight = 0.6
+                           aHorizontalAlignment:=Style.HorizontalAlignments.Center,
+                           aVerticalAlignment:=Style.VerticalAlignments.Middle,
+                           colspan:=1,
+                           rowspan:=1,
+                           nBorderTop:=0.02,
+                           nBorderBottom:=0.02,
+                           nBorderLeft:=0.02,
+                           nBorderRight:=0.02,
+                           nPaddingLeft:=0.05,
+                           nPaddingRight:=0.05,
+                           nPaddingTop:=0.05,
+                           nPaddingBottom:=0.05).FixedHeight = 0.6
             Next i
         End Sub
 

@@ -249,11 +249,11 @@ Public Class HandoverReportELOT60364
         table.AddCell($" {vbCrLf}Χώρος/τμήμα{vbCrLf}εγκατάστασης{vbCrLf} ", ,, HorizontalAlignments.Justify,, 3, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05,, 1.5)
         table.Cell_ActiveHorizontalAlignment = HorizontalAlignments.Right
         For i = 0 To 16
-            table.AddCell($"<i>{If(i < Rooms.Count, CType(Rooms(i), Architectural.Elements.Element).Name, " - ")}</i>", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical, 1.5)
+            table.AddCell($"<i>{If(i < Rooms.Count, CType(Rooms(i), Architectural.Elements.Element).Name, " - ")}</i>", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop, 1.5)
         Next
-        table.AddCell("Σύνολο", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.06, 0.06, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical)
-        table.AddCell($"Ισχύς φωτισμού & {vbCrLf}ηλ.συσκευών (kW)", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.06, 0.06, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical)
-        table.AddCell($"Ισχύς ηλεκτρικών{vbCrLf}μηχανημάτων (kW)", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.06, 0.06, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical)
+        table.AddCell("Σύνολο", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.06, 0.06, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop)
+        table.AddCell($"Ισχύς φωτισμού & {vbCrLf}ηλ.συσκευών (kW)", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.06, 0.06, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop)
+        table.AddCell($"Ισχύς ηλεκτρικών{vbCrLf}μηχανημάτων (kW)", ,,, VerticalAlignments.Bottom, 1, 2, 0.02, 0.06, 0.06, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop)
         table.AddCell($" {vbCrLf}Αριθμός ηλεκτ.{vbCrLf}συσκευών & ηλ.{vbCrLf}εξοπλισμού,μηχανημάτων ",,, HorizontalAlignments.Center,, 3, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05,, 1.5)
         Dim RowDictionary As New Dictionary(Of Libraries.Symbol, Integer)
         Dim SepratRowDictionary As New Dictionary(Of Elements.eSymbol, Integer)
@@ -280,15 +280,15 @@ Public Class HandoverReportELOT60364
         For r = 1 To RowCount
             table.Cell_ActiveHorizontalAlignment = HorizontalAlignments.Right
             If IsMainSymbolPage Then
-                If r = 1 Then table.AddCell("Ηλεκτρικός εξοπλισμός", Arial8,,, VerticalAlignments.Bottom, 1, row14, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical, -1)
-                If r = row15 Then table.AddCell($"Σταθερές ηλεκτρικές συσκευές και {vbCrLf}ηλ. μηχανήματα", Arial8,,, VerticalAlignments.Bottom, 1, row9, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical, -1)
-                If r = row24 Then table.AddCell("Φωτιστικα", Arial8,,, VerticalAlignments.Bottom, 1, row3, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical, -1)
+                If r = 1 Then table.AddCell("Ηλεκτρικός εξοπλισμός", Arial8,,, VerticalAlignments.Bottom, 1, row14, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop, -1)
+                If r = row15 Then table.AddCell($"Σταθερές ηλεκτρικές συσκευές και {vbCrLf}ηλ. μηχανήματα", Arial8,,, VerticalAlignments.Bottom, 1, row9, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop, -1)
+                If r = row24 Then table.AddCell("Φωτιστικα", Arial8,,, VerticalAlignments.Bottom, 1, row3, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop, -1)
                 AddSymbolNames(table, r, row15, row24)
                 ' AddSymbolNames leaves the alignment at Center, so it is reset to keep the count
                 ' cells right-aligned.
                 table.Cell_ActiveHorizontalAlignment = HorizontalAlignments.Right
             Else
-                If r = 1 Then table.AddCell("", Arial8,,, VerticalAlignments.Bottom, 1, RowCount, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical, -1)
+                If r = 1 Then table.AddCell("", Arial8,,, VerticalAlignments.Bottom, 1, RowCount, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop, -1)
                 Dim IsSmphRow = False
                 For Each smbRow In RowDictionary
                     If smbRow.Value = r Then

@@ -202,12 +202,12 @@ Public Class HandoverReportOld : Inherits Documents.Section
 
             Dim room As String = " - "
             If I < Rooms.Count Then room = Rooms(I).Name
-            table.AddCell(String.Format("<i>{0}</i>", room), , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2,,,,,,,,, Documents.Table.Cell.TextOrientations.Vertical, 1.5)
+            table.AddCell(String.Format("<i>{0}</i>", room), , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2,,,,,,,,, Documents.Table.Cell.TextOrientations.VerticalBottomTop, 1.5)
 
         Next
-        table.AddCell("Σύνολο", , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2, , 0.06, 0.06,,,,,, Documents.Table.Cell.TextOrientations.Vertical)
-        table.AddCell(String.Format("Βαθμός{0}Προστασίας ΙΡ", vbNewLine), , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2, , 0.06, 0.06,,,,,, Documents.Table.Cell.TextOrientations.Vertical)
-        table.AddCell(String.Format("Εγκατεστημένη{0}Ισχύς (ΚW)", vbNewLine), , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2, , 0.06, 0.06,,,,,, Documents.Table.Cell.TextOrientations.Vertical)
+        table.AddCell("Σύνολο", , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2, , 0.06, 0.06,,,,,, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
+        table.AddCell(String.Format("Βαθμός{0}Προστασίας ΙΡ", vbNewLine), , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2, , 0.06, 0.06,,,,,, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
+        table.AddCell(String.Format("Εγκατεστημένη{0}Ισχύς (ΚW)", vbNewLine), , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, 2, , 0.06, 0.06,,,,,, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
         table.AddCell(String.Format(" {0}Αριθμός ηλεκτ.{1}συσκευών & υλικών{2} ", vbNewLine, vbNewLine, vbNewLine), , , Documents.Style.HorizontalAlignments.Left, , 3,,,,,,,,,,, 1.5)
 
         Dim LibSymbolsDic As New Dictionary(Of Electrical.Libraries.Symbol, Integer)
@@ -236,9 +236,9 @@ Public Class HandoverReportOld : Inherits Documents.Section
 
             ' The three group labels span PowerConsumersrow, LightRowSpan and LightPointRowSpan
             ' rows, covering rows 1 to RowsCount with no gap.
-            If I = 1 Then table.AddCell("Ηλεκτρολογικό υλικό", Arial8, , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, PowerConsumersrow,,,,,,,,, Documents.Table.Cell.TextOrientations.Vertical)
-            If I = ApplianceAndLightNameRow Then table.AddCell(String.Format("Γραμμές σταθερών ηλεκτρικών{0}συσκευών & κινητήρων", vbNewLine), Arial8, , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, LightRowSpan,,,,,,,,, Documents.Table.Cell.TextOrientations.Vertical)
-            If I = LightPointsRow Then table.AddCell(String.Format("Φωτιστικό{0}σημείo", vbNewLine), Arial8, , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, LightPointRowSpan,,,,,,,,, Documents.Table.Cell.TextOrientations.Vertical)
+            If I = 1 Then table.AddCell("Ηλεκτρολογικό υλικό", Arial8, , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, PowerConsumersrow,,,,,,,,, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
+            If I = ApplianceAndLightNameRow Then table.AddCell(String.Format("Γραμμές σταθερών ηλεκτρικών{0}συσκευών & κινητήρων", vbNewLine), Arial8, , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, LightRowSpan,,,,,,,,, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
+            If I = LightPointsRow Then table.AddCell(String.Format("Φωτιστικό{0}σημείo", vbNewLine), Arial8, , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, 1, LightPointRowSpan,,,,,,,,, Documents.Table.Cell.TextOrientations.VerticalBottomTop)
 
             If IsMainSymbolPage Then
 

@@ -43,14 +43,14 @@ Partial Public Class InspectionProtocol
                 .AddCell("<b> Η ηλεκτρική εγκατάσταση αυτή ανταποκρίνεται στις απαιτήσεις του ΚΕΗΕ και της Κ.Υ.Α. Φ Α’ 50/12081/642/26.07.2006 κατά τον χρόνο ελέγχου   Ναι </b>" & CheckBox(_IP.AcceptanceCheck) & "     <b>Όχι</b> " & CheckBox(Not _IP.AcceptanceCheck), Nothing, Nothing, Style.HorizontalAlignments.Left, Style.VerticalAlignments.Middle, 8, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
             End If
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-            .AddCell("Ο αδειούχος ηλεκτρολόγος εγκαταστάτης" & vbCrLf & "<sub><i>(Σφραγίδα, Yπογραφή)</i></sub>", Nothing, Nothing, Style.HorizontalAlignments.NotDefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
-            .AddCell("O παραλαμβάνων το πρωτόκολλο ελέγχου ιδιοκτήτης ή χρήστης" & vbCrLf & "<sub><i>(Όνομα, Yπογραφή)</i></sub>", Nothing, Nothing, Style.HorizontalAlignments.NotDefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
+            .AddCell("Ο αδειούχος ηλεκτρολόγος εγκαταστάτης" & vbCrLf & "<sub><i>(Σφραγίδα, Yπογραφή)</i></sub>", Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
+            .AddCell("O παραλαμβάνων το πρωτόκολλο ελέγχου ιδιοκτήτης ή χρήστης" & vbCrLf & "<sub><i>(Όνομα, Yπογραφή)</i></sub>", Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
             .AddRowWithEmptyCells()
             ' The stamp row uses the document's "Stamp" style, and Arial8 is restored before the
             ' place and date row.
             .Cell_ActiveStyle = _Doc.GetStyle("Stamp")
-            .AddCell(_El.GetStamp(_YDE.StampCheck), Nothing, Nothing, Style.HorizontalAlignments.NotDefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
-            .AddCell(_YDE.PayerStamp, Nothing, Nothing, Style.HorizontalAlignments.NotDefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
+            .AddCell(_El.GetStamp(_YDE.StampCheck), Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
+            .AddCell(_YDE.PayerStamp, Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Middle, 4, 1, 0.02!, 0.02!, 0.02!, 0.02!, 0.05!, 0.05!, 0.05!, 0.05!)
             .AddRowWithEmptyCells()
             .Cell_ActiveStyle = Arial8
             .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Left

@@ -30,7 +30,7 @@ Namespace Installations.Reports
                 ' The title spans the number and label columns of the first block. The two empty
                 ' cells added further on fill those columns for the other blocks.
                 .AddCell("<b> 1. Οπτικός έλεγχος:</b>",
-                          TextStyle:=Arial10, ColSpan:=2)
+                          style:=Arial10, colspan:=2)
                 ' Style and alignment stay active for every following AddCell until changed again.
                 ' That is why each cell group sets both first.
                 .Cell_ActiveStyle = Arial7
@@ -160,8 +160,8 @@ Namespace Installations.Reports
                 ' Arial9 explicitly. It is added last, so it forms the row that LastRowCells
                 ' returns below.
                 .Cell_ActiveHorizontalAlignment = Documents.Style.HorizontalAlignments.Left
-                .AddCell("Παρατηρήσεις : <i>" & Me._IP.OpticalCheckRemarks & "</i>", TextStyle:=Arial9,
-                         ColSpan:=MAX_ROWS_FIRST_PAGE, ParagraphLineSpacing:=0.8)
+                .AddCell("Παρατηρήσεις : <i>" & Me._IP.OpticalCheckRemarks & "</i>", style:=Arial9,
+                         colspan:=MAX_ROWS_FIRST_PAGE)
                 .KeepTogether = True
             End With
 

@@ -34,7 +34,7 @@ Partial Public Class InspectionProtocol
 			If Me._IP.AccordingToIndex = Installations.InspectionProtocol.Norm.ELOTHD384 Then
 				' First header row spans 1+1+3+2+2+4+2+1 = 16 columns. The first two cells span
 				' both header rows, so the second header row supplies only the other 14.
-				.AddCell("Aρ. Ηλεκτρικού" & vbCrLf & "Κυκλώματος", , , , , 1, 2, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
+				.AddCell("Aρ. Ηλεκτρικού" & vbCrLf & "Κυκλώματος", , , , , 1, 2, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
 				.AddCell("Χώρος /Τμήμα εγκατάστασης,  Χρήση ", , , , , 1, 2, , , , , , , , , , -1)
 				.AddCell("Γραμμή τροφοδοσίας/ καλώδιο", , , , , 3, 1, , , , , , , , , , -1)
 				.AddCell("3.2 Αντίσταση μόνωσης Riso(MΩ)", , , , , 2, 1, , , , , , , , , , -1)
@@ -45,11 +45,11 @@ Partial Public Class InspectionProtocol
 
 				.AddCell("Από-κλιση", , , , , 1, 1, , , , , , , , , , -1)
 				.AddCell("Τύπος καλωδίου", , , , , 1, 1, , , , , , , , , , -1)
-				.AddCell("Αρ." & vbCrLf & "Αγωγών", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
-				.AddCell("Διατομή" & vbCrLf & "αγωγού", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
+				.AddCell("Αρ." & vbCrLf & "Αγωγών", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
+				.AddCell("Διατομή" & vbCrLf & "αγωγού", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
 
-				.AddCell("Με κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
-				.AddCell("Χωρίς κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
+				.AddCell("Με κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
+				.AddCell("Χωρίς κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
 
 				.AddCell("Είδος/" & vbCrLf & "Χαρακτη-" & vbCrLf & "ριστική", , , , , 1, 1, , , , , , , , , , -1)
 
@@ -68,7 +68,7 @@ Partial Public Class InspectionProtocol
 				.AddCell("", , , , , 1, 1, , , , , , , , , , -1)
 
 			Else
-				.AddCell("Aρ. Ηλεκτρικού" & vbCrLf & "Κυκλώματος", , , , , 1, 2, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
+				.AddCell("Aρ. Ηλεκτρικού" & vbCrLf & "Κυκλώματος", , , , , 1, 2, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
 				.AddCell("Χώρος /Τμήμα εγκατάστασης,  Χρήση ", , , , , 1, 2, , , , , , , , , , -1)
 				.AddCell("Γραμμή τροφοδοσίας/ καλώδιο", , , , , 3, 1, , , , , , , , , , -1)
 				.AddCell("3.2 Αντίσταση μόνωσης Riso(MΩ)" & vbCrLf & "<sub>(άρθρο 304)</sub>", , , , , 2, 1, , , , , , , , , , -1)
@@ -79,11 +79,11 @@ Partial Public Class InspectionProtocol
 
 				.AddCell("Από-κλιση", , , , , 1, 1, , , , , , , , , , -1)
 				.AddCell("Τύπος καλωδίου", , , , , 1, 1, , , , , , , , , , -1)
-				.AddCell("Αρ." & vbCrLf & "Αγωγών", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
-				.AddCell("Διατομή" & vbCrLf & "αγωγού", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
+				.AddCell("Αρ." & vbCrLf & "Αγωγών", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
+				.AddCell("Διατομή" & vbCrLf & "αγωγού", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
 
-				.AddCell("Με κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
-				.AddCell("Χωρίς κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.Vertical, -1)
+				.AddCell("Με κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
+				.AddCell("Χωρίς κατα-" & vbCrLf & "ναλώσεις", , , , , 1, 1, , , , , , , , , Table.Cell.TextOrientations.VerticalBottomTop, -1)
 
 				.AddCell("Είδος/" & vbCrLf & "Χαρακτη-" & vbCrLf & "ριστική", , , , , 1, 1, , , , , , , , , , -1)
 

@@ -37,11 +37,11 @@ Partial Class InspectionProtocol
         With tbl
             ' The other header cells fill ten columns, so this title has to cover the first two
             ' for the row to total twelve.
-            .AddCell("<b> 1. Οπτικός έλεγχος:</b>", Arial10, , , VelmeMex.Documents.Table.Cell.VerticalAlignments.Middle, 2, 1)
+            .AddCell("<b> 1. Οπτικός έλεγχος:</b>", Arial10, , , VelmeMex.Documents.Style.VerticalAlignments.Middle, 2, 1)
             ' Style and alignment set here stay in effect for every following AddCell until
             ' changed again, so each label and checkbox pair below sets them again.
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell("καλά")
             tmpNallalike.Add(.AddCell("όχι"))
             ' Empty cells over the number and description columns of the second group, keeping its
@@ -55,106 +55,106 @@ Partial Class InspectionProtocol
             .AddCell("καλά")
             .AddCell("όχι")
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             ' Cells fill row by row, so each row takes one item from each group in turn. Adding a
             ' check out of this order moves it into another group's columns.
             .AddCell(" 1.1.")
             .AddCell("Μέτρα προστασίας από ηλεκτροπληξία" & vbCrLf & "(άρθρα 7, 8, 9 & 10)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_1yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_1no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.5.")
             .AddCell("Επιλογή διατομών αγωγών (άρθρα  21," & vbCrLf & " 22, 125 έως & 134)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_5yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_5no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.9.")
             .AddCell("Μηχανές & εξαρτήματα (άρθρα 104 έως & 113)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_9yes))
             .AddCell(CheckBox(_IP.OpticalCheck_1_9no))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell(" 1.2.")
             .AddCell("Μέτρα προστασίας από πυρκαγιά" & vbCrLf & "(άρθρο 11)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_2yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_2no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.6.")
             .AddCell("Αναγνώριση αγωγών ουδετέρου &" & vbCrLf & "γείωσης (άρθρα 21 & 22)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_6yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_6no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.10.")
             .AddCell("Γραμμές εντός οικοδομών" & vbCrLf & " (άρθρα 175 έως & 178)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_10yes))
             .AddCell(CheckBox(_IP.OpticalCheck_1_10no))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell(" 1.3.")
             .AddCell("Φωτισμός ασφαλείας, οδηγίες &" & vbCrLf & "προειδοποιητικές πινακίδες (άρθρα12, 13 ")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_3yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_3no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.7.")
             .AddCell("Εγκαταστ. ζεύξεως, πίνακες διανομής," & vbCrLf & "διακόπτες (άρθρα 29 έως & 37 και 43 έως & ")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_7yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_7no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.11.")
             .AddCell("Ειδικές διατάξεις για χώρους ορισμένης" & vbCrLf & "κατηγορίας (άρθρα 179 έως & 274)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_11yes))
             .AddCell(CheckBox(_IP.OpticalCheck_1_11no))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell(" 1.4.")
             .AddCell("Γειώσεις προστασίας (άρθρα 16 έως & 28) ")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_4yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_4no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.8.")
             .AddCell("Επιλογή & ρύθμιση των διατάξεων" & vbCrLf & "προστασίας (άρθρα 50 έως & 61)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_8yes))
             tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_8no)))
             .Cell_ActiveStyle = Arial6
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.12.")
             .AddCell("Πινακίδα δοκιμής RCD (ΚΥΑ Φ Α’ " & vbCrLf & "50/12081/642 της 26/07/2006)")
             .Cell_ActiveStyle = Arial10
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Center
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_12yes))
             .AddCell(CheckBox(_IP.OpticalCheck_1_12no))
             ' The style is still Arial10 here; the remarks cell passes Arial9 itself.
-            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Table.Cell.HorizontalAlignments.Right
-            .AddCell(" Παρατηρήσεις : " & "<i>" & _IP.OpticalCheckRemarks & "</i>", Arial9, , , VelmeMex.Documents.Table.Cell.VerticalAlignments.Middle, MAX_ROWS_FIRST_PAGE, 1, , , , , , , , , VelmeMex.Documents.Table.Cell.TextOrientations.Horizontal, 0.8)
+            .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
+            .AddCell(" Παρατηρήσεις : " & "<i>" & _IP.OpticalCheckRemarks & "</i>", Arial9, , , VelmeMex.Documents.Style.VerticalAlignments.Middle, MAX_ROWS_FIRST_PAGE, 1, , , , , , , , , VelmeMex.Documents.Table.Cell.TextOrientations.Horizontal, 0.8)
 
         End With
 

@@ -27,12 +27,12 @@ Namespace Installations.Reports
                 ' Header cells go into CheckBoxCells too, so the right border drawn later runs
                 ' down each tick-box column from the header.
                 CheckBoxCells.Add(.AddCell("Συμμόρφωση"))
-                .AddCell()
-                .AddCell()
+                .AddCell("")
+                .AddCell("")
 
                 CheckBoxCells.Add(.AddCell("Συμμόρφωση"))
-                .AddCell()
-                .AddCell()
+                .AddCell("")
+                .AddCell("")
 
                 CheckBoxCells.Add(.AddCell("Συμμόρφωση"))
 

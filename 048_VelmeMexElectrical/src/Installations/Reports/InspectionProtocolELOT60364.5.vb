@@ -27,7 +27,7 @@ Namespace Installations.Reports
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 ' Spanning 2 leaves 7 cells in this row, so the three headers land on columns 3, 6
                 ' and 9, above the checkboxes.
-                .AddCell($"<b> 2. Δοκιμές :</b>", Arial8, rowsSpan:=2)
+                .AddCell($"<b> 2. Δοκιμές :</b>", Arial8, rowspan:=2)
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
 
                 .Cell_ActiveStyle = Arial6
@@ -46,19 +46,19 @@ Namespace Installations.Reports
                 ' Items go 2.1, 2.3, 2.5 here and 2.2, 2.4, 2.6 next, so the numbering runs down
                 ' each group; each label must stay beside its own TestingCheck_n.
                 .AddCells({" 2.1.", "Δοκιμές πολικότητας <sub>(παράγραφος 6.4.3.6)</sub>"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_1), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_1), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.3.", "Δοκιμές ακολουθίας φάσεων <sub>(παράγραφος 6.4.3.9)</sub>"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_3), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_3), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.5.", "Δοκιμές λειτουργίας και χειρισμών <sub>(παράγραφος 6.4.3.10)</sub>"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_5), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_5), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
 
 
                 .AddCells({" 2.2.", "Δοκιμές προστασίας με αυτόματη διακοπή προφοδοσίας <sub>(παράγραφος 6.4.3.7)</sub>"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_2), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_2), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.4.", "Δοκιμές πρόσθετων μέτρων <sub>(παράγραφος 6.4.3.8)</sub>"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_4), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_4), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.6.", "Δοκιμές διακοπής και απομόνωσης"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_6), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_6), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
 
 
                 'Last row.
@@ -66,7 +66,7 @@ Namespace Installations.Reports
                 .Cell_ActiveStyle = Arial8
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 ' A span of 9 makes the remarks one full-width last row.
-                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial8, rowsSpan:=9, textAlpha:=0.8F)
+                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial8, rowspan:=9)
 
                 .KeepTogether = True
 
@@ -100,7 +100,7 @@ Namespace Installations.Reports
                 'First row.
                 .Cell_ActiveStyle = Arial7
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .AddCell($"<b> 2. Δοκιμές :</b>", Arial10, rowsSpan:=2)
+                .AddCell($"<b> 2. Δοκιμές :</b>", Arial10, rowspan:=2)
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
 
                 .Cell_ActiveStyle = Arial6
@@ -119,25 +119,25 @@ Namespace Installations.Reports
                 ' Same down-each-group order as the other variant; keep each label beside its
                 ' check.
                 .AddCells({" 2.1.", "Έλεγχοι, δοκιμές πολικότητας (άρθρο 612.7)"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_1), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_1), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.3.", "Κατεύθυνση φοράς των 3φ κινητήρων"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_3), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_3), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.5.", "Δοκιμές λειτουργίας ((άρθρο 612.8)"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_5), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_5), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
 
 
                 .AddCells({" 2.2.", "Δοκιμές λειτουργίας διατάξεων διαφορικου ρεύματος (παράγραφος 531.2.1.5)"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_2), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_2), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.4.", "Κατεύθυνση πεδίου φοράς 3φ πριζών"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_4), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_4), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
                 .AddCells({"2.6.", "Δοκιμές διακοπής και απομόνωσης"})
-                c.Add(.AddCell(CheckBox(_IP.TestingCheck_6), Arial10, hal:=Style.HorizontalAlignments.Right))
+                c.Add(.AddCell(CheckBox(_IP.TestingCheck_6), Arial10, aHorizontalAlignment:=Style.HorizontalAlignments.Right))
 
 
                 'Last row.
                 .Cell_ActiveStyle = Arial10
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial9, rowsSpan:=9, textAlpha:=0.8F)
+                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial9, rowspan:=9)
 
                 .KeepTogether = True
 

@@ -20,11 +20,11 @@ Namespace Installations.Reports
                 .Cell_ActiveStyle = Arial6
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 _ComplianceCells.Add(.AddCell("Συμμόρφωση"))
-                .AddCell()
-                .AddCell()
+                .AddCell("")
+                .AddCell("")
                 _ComplianceCells.Add(.AddCell("Συμμόρφωση"))
-                .AddCell()
-                .AddCell()
+                .AddCell("")
+                .AddCell("")
                 _ComplianceCells.Add(.AddCell("Συμμόρφωση"))
 
                 .Cell_ActiveStyle = Arial7

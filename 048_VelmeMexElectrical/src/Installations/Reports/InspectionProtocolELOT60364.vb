@@ -167,14 +167,14 @@ Namespace Installations.Reports
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
 
                 .AddCell("Πρωτόκολλο Ελέγχου Νο : <b><i>" & _IP.No & "</i></b>" & vbCrLf &
-                 " <sub><i>με βάση την κείμενη νομοθεσία</i></sub> ", Arial9,, -1, VerticalAlignments.Bottom, 1, 2, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.4, 0.05)
+                 " <sub><i>με βάση την κείμενη νομοθεσία</i></sub> ", Arial9,, -1, Style.VerticalAlignments.Bottom, 1, 2, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.4, 0.05)
                 .Cell_ActiveStyle = Arial8
 
                 .AddCell($"Ιδιοκτήτης   {CheckBox(_YDE.OwnerCheck)}           Καταναλωτής  {CheckBox(_YDE.UserCheck)}" & vbCrLf &
                          "<sub>Όνομα ή Επωνυμία / Επώνυμο</sub>" & vbCrLf & vbCrLf &
-                         $"<b><i>{_YDE.PayerName}</i></b>",,,, VerticalAlignments.Middle, 1, 2, 0.02, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell(" Αρ.παροχής : " & vbCrLf & $"<b><i>{_YDE.PPCNo}</i></b>", Arial8,,, VerticalAlignments.Middle, 1, 1, 0.02, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell(" Διεύθυνση :" & vbCrLf & $" <b><i>{_YDE.Street} {_YDE.ApartmentNumber}</i></b>", Arial8,,, VerticalAlignments.Middle, 1, 1, 0, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                         $"<b><i>{_YDE.PayerName}</i></b>",,,, Style.VerticalAlignments.Middle, 1, 2, 0.02, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(" Αρ.παροχής : " & vbCrLf & $"<b><i>{_YDE.PPCNo}</i></b>", Arial8,,, Style.VerticalAlignments.Middle, 1, 1, 0.02, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(" Διεύθυνση :" & vbCrLf & $" <b><i>{_YDE.Street} {_YDE.ApartmentNumber}</i></b>", Arial8,,, Style.VerticalAlignments.Middle, 1, 1, 0, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 ' The owner table is kept whole on one page.
                 .KeepTogether = True
 
@@ -196,19 +196,19 @@ Namespace Installations.Reports
                 Select Case _IP.AccordingToIndex
                     Case Installations.InspectionProtocol.Norm.ELOT60364
                         .AddCell("<b>Πρωτόκολλο Ελέγχου Εσωτερικής Ηλεκτρικής Εγκατάστασης κατά ΕΛΟΤ 60364 </b>",
-                    Arial11, , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                    Arial11, , , Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                     Case Installations.InspectionProtocol.Norm.ELOTHD384
                         .AddCell("<b>Πρωτόκολλο Ελέγχου Εσωτερικής Ηλεκτρικής Εγκατάστασης κατά ΕΛΟΤ HD 384 </b>",
-                    Arial11, , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                    Arial11, , , Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                     ' Any norm other than the two above gets the KEHE title.
                     Case Else
                         .AddCell("<b>Πρωτόκολλο Ελέγχου Εσωτερικής Ηλεκτρικής Εγκατάστασης κατά KEHE </b>",
-                    Arial11, , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                    Arial11, , , Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
                 End Select
                 ' This page is always numbered 1. The total comes from TotalPages.
                 .AddCell("Σελίδα <b><i>" & _PageNo.ToString & "</i></b> από <b><i>" & _nTotalPages.ToString() & "</i></b>",
-                Arial9, , Style.HorizontalAlignments.Right, VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                Arial9, , Style.HorizontalAlignments.Right, Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
                 .ClearBorders()
             End With
@@ -220,9 +220,9 @@ Namespace Installations.Reports
         Private Function GetElectricianTable() As Table
             Dim t As New Table(PageNetWidth, New Single() {33, 67})
             With t
-                .AddCell(GetInspectionProtocolTypeTable, , , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(GetInspectionProtocolTypeTable, , , , Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 ' Zero padding lets the nested details table fill its cell up to the borders.
-                .AddCell(GetElectricianDetailsTable, , , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05).PaddingAll = 0
+                .AddCell(GetElectricianDetailsTable, , , , Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05).PaddingAll = 0
 
             End With
             Return t
@@ -237,30 +237,30 @@ Namespace Installations.Reports
 
                 Select Case _IP.AccordingToIndex
                     Case Installations.InspectionProtocol.Norm.ELOT60364
-                        .AddCell("<b>Αρχικός έλεγχος </b>",, , , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                        .AddCell("<b>Αρχικός έλεγχος </b>",, , , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
+                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                     Case Installations.InspectionProtocol.Norm.ELOTHD384
                         .AddCell("<b>Αρχικός έλεγχος *</b>" & vbCrLf &
-                                 "<sub>(*) Με τους περιορισμούς της παραγράφου 5 του άρθρου 6</sub>",,, , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                                 "<sub>(*) Με τους περιορισμούς της παραγράφου 5 του άρθρου 6</sub>",,, , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
+                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                     Case Installations.InspectionProtocol.Norm.KEHE
                         ' KEHE prints no initial-inspection row. Two empty cells fill that row, so
                         ' the following label/checkbox pairs stay in their columns.
-                        .AddCell("",, , , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                        .AddCell("",,, , VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                        .AddCell("",, , , Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                        .AddCell("",,, , Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 End Select
                 ' This runs after the norm-specific row, so those cells lose their borders too.
                 .ClearBorders()
-                .AddCell("<b>Τακτικός Επανέλεγχος </b>",,, , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDERegularInspection),, , Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
-                .AddCell("<b>Έκτακτος έλεγχος </b>",,, , VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection),, , Element.HorizontalAlignments.Center, VerticalAlignments.Middle, , , 0.0, 0.0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
-                .AddCell("<b>Αιτία έκτακτου ελέγχου:</b>",, , , VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
+                .AddCell("<b>Τακτικός Επανέλεγχος </b>",,, , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDERegularInspection),, , Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                .AddCell("<b>Έκτακτος έλεγχος </b>",,, , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection),, , Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0.0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                .AddCell("<b>Αιτία έκτακτου ελέγχου:</b>",, , , Style.VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
                 Dim s = "(προσδιορίστε)..............................................."
                 ' The reason prints only for an extraordinary inspection with a reason filled in.
                 ' Otherwise the dotted prompt is left for handwriting. In VB a Nothing string
                 ' equals "", so a missing reason also gives the prompt.
-                .AddCell(If(_YDE.ExtraOrdinaryInspectionReason = "" Or Not _YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection, s, "<b><i>" & _YDE.ExtraOrdinaryInspectionReason & "</i></b>"),,, , VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
+                .AddCell(If(_YDE.ExtraOrdinaryInspectionReason = "" Or Not _YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection, s, "<b><i>" & _YDE.ExtraOrdinaryInspectionReason & "</i></b>"),,, , Style.VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
 
             End With
             Return t
@@ -273,19 +273,19 @@ Namespace Installations.Reports
             With t
                 .Cell_ActiveStyle = Arial8
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .AddCell(" Ηλεκτρολόγος εγκαταστάτης",,, , VerticalAlignments.Middle, , , 0, 0, 0, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell(" Αρ. άδειας/βεβ.αναγγελίας :",,, , VerticalAlignments.Middle, , , 0.02, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell(" <i>Όνομα / Επώνυμο</i>",,, , VerticalAlignments.Middle, 1, 2, 0.0, 0, 0.0, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(" Ηλεκτρολόγος εγκαταστάτης",,, , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(" Αρ. άδειας/βεβ.αναγγελίας :",,, , Style.VerticalAlignments.Middle, , , 0.02, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(" <i>Όνομα / Επώνυμο</i>",,, , Style.VerticalAlignments.Middle, 1, 2, 0.0, 0, 0.0, 0.02, 0.05, 0.05, 0.05, 0.05)
                 ' Empty fields print a dotted line so they can be filled in by hand. As above,
                 ' Nothing counts as empty.
-                .AddCell($" {If(_El.License = "", "......................................", "<b><i>" & _El.License & "</i></b>")}",,, , VerticalAlignments.Middle, , , 0.0, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell(" Ειδικότητα / Ομάδα : " & vbCrLf,,,, VerticalAlignments.Middle, , , 0.0, 0.0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell($" {If(_El.Name = "", ".............................................................................", "<b><i>" & _El.Name & "</i></b>")}",,,, VerticalAlignments.Middle, 1, 2, 0.0, 0.02, 0, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell($" {If(_El.Eidikotita = "", "......................................", "<b><i>" & _El.Eidikotita & "</i></b>")}",,, , VerticalAlignments.Middle, , , 0.0, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                .AddCell($" Κατηγορία :  <b><i>{_El.Category}</b></i>",,, , VerticalAlignments.Middle, , , 0.0, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell($" {If(_El.License = "", "......................................", "<b><i>" & _El.License & "</i></b>")}",,, , Style.VerticalAlignments.Middle, , , 0.0, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(" Ειδικότητα / Ομάδα : " & vbCrLf,,,, Style.VerticalAlignments.Middle, , , 0.0, 0.0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell($" {If(_El.Name = "", ".............................................................................", "<b><i>" & _El.Name & "</i></b>")}",,,, Style.VerticalAlignments.Middle, 1, 2, 0.0, 0.02, 0, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell($" {If(_El.Eidikotita = "", "......................................", "<b><i>" & _El.Eidikotita & "</i></b>")}",,, , Style.VerticalAlignments.Middle, , , 0.0, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell($" Κατηγορία :  <b><i>{_El.Category}</b></i>",,, , Style.VerticalAlignments.Middle, , , 0.0, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 ' With AllowFullEHECategoryName the short name and sub-category code are printed.
                 ' Otherwise the category code and numeric sub-category id are printed.
-                .AddCell($" Κατηγορία εγκατάστασης:  <b><i>{If(_YDE.AllowFullEHECategoryName, _YDE.EHECategoryShortName, _YDE.EHECategoryCode)}</b></i>    Κωδ. <b><i>{If(_YDE.AllowFullEHECategoryName, _YDE.EHESubCategoryCode, _YDE.EHESubCategoryId.ToString())}</b></i>",,,, VerticalAlignments.Middle, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell($" Κατηγορία εγκατάστασης:  <b><i>{If(_YDE.AllowFullEHECategoryName, _YDE.EHECategoryShortName, _YDE.EHECategoryCode)}</b></i>    Κωδ. <b><i>{If(_YDE.AllowFullEHECategoryName, _YDE.EHESubCategoryCode, _YDE.EHESubCategoryId.ToString())}</b></i>",,,, Style.VerticalAlignments.Middle, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
             End With
             Return t
@@ -300,9 +300,9 @@ Namespace Installations.Reports
 
                 ' Voltage uses N0, so no decimals are printed; e.g. 3 phases at 400 give "3~/400
                 ' V".
-                .AddCell($" Ονομαστική τάση :   <b><i>{MainPinakas.Phases}~/{MainPinakas.Voltage:N0} V</b></i>",,,, VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, , 0.6)
+                .AddCell($" Ονομαστική τάση :   <b><i>{MainPinakas.Phases}~/{MainPinakas.Voltage:N0} V</b></i>",,,, Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, , 0.6)
                 ' The form has a single TN box, so it is ticked for any of TN-S, TN-C or TN-C-S.
-                .AddCell($" Δίκτυο τροφοδοσίας :   ΤΤ-Σύστημα {CheckBox(_S.EarthingSystemIndex = EarthingSystem.TT)}   ΤΝ-Σύστημα {CheckBox(_S.EarthingSystemIndex = EarthingSystem.TN_S Or _S.EarthingSystemIndex = EarthingSystem.TN_C Or _S.EarthingSystemIndex = EarthingSystem.TN_C_S)}   ΙΤ-Σύστημα {CheckBox(_S.EarthingSystemIndex = EarthingSystem.IT)}",,,, VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+                .AddCell($" Δίκτυο τροφοδοσίας :   ΤΤ-Σύστημα {CheckBox(_S.EarthingSystemIndex = EarthingSystem.TT)}   ΤΝ-Σύστημα {CheckBox(_S.EarthingSystemIndex = EarthingSystem.TN_S Or _S.EarthingSystemIndex = EarthingSystem.TN_C Or _S.EarthingSystemIndex = EarthingSystem.TN_C_S)}   ΙΤ-Σύστημα {CheckBox(_S.EarthingSystemIndex = EarthingSystem.IT)}",,,, Style.VerticalAlignments.Middle, , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
             End With
             t.SetCellBorders(0.02)

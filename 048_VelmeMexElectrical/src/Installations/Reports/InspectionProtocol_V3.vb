@@ -67,14 +67,14 @@ Namespace Installations.Reports
         No_RightBorder_Cells.Add(
           .AddCell("όχι")
         )
-        .AddCell()
-        .AddCell()
+        .AddCell("")
+        .AddCell("")
         .AddCell("καλά")
         No_RightBorder_Cells.Add(
           .AddCell("όχι")
         )
-        .AddCell()
-        .AddCell()
+        .AddCell("")
+        .AddCell("")
         .AddCell("καλά")
         .AddCell("όχι")
         '-------------------- 2.1.
@@ -207,7 +207,7 @@ Namespace Installations.Reports
           .AddCell(CheckBox(_IP.MeasurementCheck_3_1no))
         )
         ' Fills the fifth column under the remarks cell.
-        .AddCell()
+        .AddCell("")
 
         .KeepTogether = True
       End With

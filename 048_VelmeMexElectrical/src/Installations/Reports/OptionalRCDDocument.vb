@@ -241,7 +241,7 @@ Public Class OptionalRCDDocument
             .Cell_ActiveHorizontalAlignment = Documents.Style.HorizontalAlignments.Center
 
 
-            .AddCell("Aρ. Ηλ. Κυκλ.", , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, , , , , , , , , , , Documents.Table.Cell.TextOrientations.VerticalUp)
+            .AddCell("Aρ. Ηλ. Κυκλ.", , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, , , , , , , , , , , Documents.Table.Cell.TextOrientations.VerticalBottomTop)
 
             .AddCell("Χώρος /Τμήμα εγκατάστασης" & vbNewLine & "Χρήση", , , , Documents.Style.VerticalAlignments.Bottom)
             .AddCell("Περιγραφή Τερματικών γραμμών", , , , Documents.Style.VerticalAlignments.Bottom)
@@ -308,7 +308,7 @@ Public Class OptionalRCDDocument
         With Table
             .Cell_ActiveStyle = Arial7
             .Cell_ActiveHorizontalAlignment = Documents.Style.HorizontalAlignments.Center
-            .AddCell("Aρ. Ηλ. Κυκλ.", , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, , , , , , , , , , , Documents.Table.Cell.TextOrientations.VerticalUp)
+            .AddCell("Aρ. Ηλ. Κυκλ.", , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Bottom, , , , , , , , , , , Documents.Table.Cell.TextOrientations.VerticalBottomTop)
 
             .AddCell("Χώρος /Τμήμα εγκατάστασης" & vbNewLine & "Χρήση", , , , Documents.Style.VerticalAlignments.Bottom)
             .AddCell("Περιγραφή Τερματικών γραμμών", , , , Documents.Style.VerticalAlignments.Bottom)

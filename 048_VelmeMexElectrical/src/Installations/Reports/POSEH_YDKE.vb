@@ -46,15 +46,15 @@ Public Class POSEH_YDKE
         Doc.Sections(0).MarginRight = 1
         Doc.Sections(0).MarginTop = 1.5
 
-        Dim StyleNoBorderNoMargin As New Style("White", Style.StyleType.All, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Color.White, Color.Black)
+        Dim StyleNoBorderNoMargin As New Style("White", Style.StyleType.Custom, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Color.White, Color.Black)
 
-        Dim UnformattedStyle As New Style("White", Style.StyleType.All, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+        Dim UnformattedStyle As New Style("White", Style.StyleType.Custom, "Segoe UI", 10, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
 
         Doc.Styles.Add(StyleNoBorderNoMargin)
         Doc.Styles.Add(UnformattedStyle)
 
-        Dim StyleSmallArial As New Style("SmallArial", Style.StyleType.All, "Arial", 7, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
-        Dim StyleArialNoSpace As New Style("ArialNoSpace", Style.StyleType.All, "Arial", 9, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+        Dim StyleSmallArial As New Style("SmallArial", Style.StyleType.Custom, "Arial", 7, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+        Dim StyleArialNoSpace As New Style("ArialNoSpace", Style.StyleType.Custom, "Arial", 9, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
 
 
         '--------------------------------------------------------------------------------------------
@@ -114,7 +114,7 @@ Public Class POSEH_YDKE
         Dim Table1 As New Table(Doc.Sections(0).PageNetWidth, New Single() {5, 15, 15, 30, 15, 20})
 
         'header
-        Table1.AddCell("(1) ΣΤΟΙΧΕΙΑ" & vbCrLf & "ΑΙΤΟΥΝΤΟΣ", StyleSmallArial, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 3, 0.01, 0.01, 0.01, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical)
+        Table1.AddCell("(1) ΣΤΟΙΧΕΙΑ" & vbCrLf & "ΑΙΤΟΥΝΤΟΣ", StyleSmallArial, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 3, 0.01, 0.01, 0.01, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop)
 
         '1st row
         Table1.AddCell("Ονοματεπώνυμο", , , , Style.VerticalAlignments.Top, 1, 1, 0.01, 0, 0, 0, 0.05, 0.05, 0.05, 0.05)
@@ -156,7 +156,7 @@ Public Class POSEH_YDKE
 
         Doc.Add(Table1)
         '------------------------------------------------------------------------------------------------------------------------------------
-        Dim StyleSmallArial2 As New Style("SmallArial", Style.StyleType.All, "Arial", 6, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+        Dim StyleSmallArial2 As New Style("SmallArial", Style.StyleType.Custom, "Arial", 6, Documents.Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
         Doc.Styles.Add(StyleSmallArial2)
 
         ' Columns 2 to 5 (17+22+15+15 = 69%) hold the property details and meter counts. Columns 6
@@ -168,7 +168,7 @@ Public Class POSEH_YDKE
         ' Spans one column and all 13 rows. The cells below must fill exactly 13 rows of columns 2
         ' to 9, so a property line and the load line beside it have to be added or removed
         ' together.
-        Table2.AddCell("(2) ΣΤΟΙΧΕΙΑ ΤΟΥ ΠΡΟΣ ΗΛΕΚΤΡΟΛΟΓΗΣΗ ΑΚΙΝΗΤΟΥ", StyleSmallArial, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 13, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Vertical)
+        Table2.AddCell("(2) ΣΤΟΙΧΕΙΑ ΤΟΥ ΠΡΟΣ ΗΛΕΚΤΡΟΛΟΓΗΣΗ ΑΚΙΝΗΤΟΥ", StyleSmallArial, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 13, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.VerticalBottomTop)
 
 
         ' Each row is four columns of property data followed by one load line (label, HP, KW,

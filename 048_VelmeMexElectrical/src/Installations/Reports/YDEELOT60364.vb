@@ -683,7 +683,7 @@ Namespace Installations.Reports
         ''' </summary>
         Private Sub AddStyle(ByVal styleName As String, ByVal fontName As String, ByVal fontSize As Single)
             Dim percent As Double = 0.9
-            If _Doc.GetStyle(styleName) Is Nothing Then _Doc.Styles.Add(New Style(styleName, Style.StyleType.Text, fontName, CSng(fontSize * percent)))
+            If _Doc.GetStyle(styleName) Is Nothing Then _Doc.Styles.Add(New Style(styleName, Style.StyleType.Custom, fontName, CSng(fontSize * percent)))
         End Sub
 
     End Class

@@ -83,16 +83,16 @@ Namespace Installations.Reports
         ''' use these exact strings, so renaming a style means renaming every lookup of it.
         ''' </summary>
         Private Sub AddDocumentStyles()
-            Dim styleCalibri As New Documents.Style("Calibri", Style.StyleType.Text, "Calibri", 8, Style.HorizontalAlignments.Justify)
-            Dim styleCalibriSmall As New Documents.Style("CalibriSmall", Style.StyleType.Text, "Calibri", 7, Style.HorizontalAlignments.Justify)
-            Dim styleCalibriNumbers As New Documents.Style("CalibriNumbers", Style.StyleType.Text, "Calibri", 8, Style.HorizontalAlignments.Justify, False, False, False, 0, 0.08)
-            Dim styleCalibriBold As New Documents.Style("CalibriBold", Style.StyleType.Text, "Calibri", 8, Style.HorizontalAlignments.Justify, True, False, False, 0.1, 0.4)
-            Dim styleCalibriHeader As New Documents.Style("CalibriHeader", Style.StyleType.Text, "Calibri", 9, Style.HorizontalAlignments.Justify, True, False, False, 0, 0)
-            Dim styleCalibriGrey As New Documents.Style("CalibriGrey", Style.StyleType.Text, "Calibri", 7, Style.HorizontalAlignments.Justify, False, False, False, 0, 0, Color.LightGray)
-            Dim styleArial As New Documents.Style("Arial", Style.StyleType.Text, "Arial", 8, Style.HorizontalAlignments.Justify, False, False, False, 0.1, 0.4)
-            Dim styleArialBold As New Documents.Style("ArialBold", Style.StyleType.Text, "Arial", 9, Style.HorizontalAlignments.Justify, True, False, False, 0.1, 0.4)
-            Dim styleArialGrey As New Documents.Style("ArialGrey", Style.StyleType.Text, "Arial", 7, Style.HorizontalAlignments.Justify, False, False, False, 0.3, 0, Color.LightGray)
-            Dim styleArialItalic As New Documents.Style("ArialItalic", Style.StyleType.Text, "Arial", 6, Style.HorizontalAlignments.Justify, False, True, False, 0, 0)
+            Dim styleCalibri As New Documents.Style("Calibri", Style.StyleType.Custom, "Calibri", 8, Style.HorizontalAlignments.Justify)
+            Dim styleCalibriSmall As New Documents.Style("CalibriSmall", Style.StyleType.Custom, "Calibri", 7, Style.HorizontalAlignments.Justify)
+            Dim styleCalibriNumbers As New Documents.Style("CalibriNumbers", Style.StyleType.Custom, "Calibri", 8, Style.HorizontalAlignments.Justify, False, False, False, 0, 0.08)
+            Dim styleCalibriBold As New Documents.Style("CalibriBold", Style.StyleType.Custom, "Calibri", 8, Style.HorizontalAlignments.Justify, True, False, False, 0.1, 0.4)
+            Dim styleCalibriHeader As New Documents.Style("CalibriHeader", Style.StyleType.Custom, "Calibri", 9, Style.HorizontalAlignments.Justify, True, False, False, 0, 0)
+            Dim styleCalibriGrey As New Documents.Style("CalibriGrey", Style.StyleType.Custom, "Calibri", 7, Style.HorizontalAlignments.Justify, False, False, False, 0, 0, Color.LightGray)
+            Dim styleArial As New Documents.Style("Arial", Style.StyleType.Custom, "Arial", 8, Style.HorizontalAlignments.Justify, False, False, False, 0.1, 0.4)
+            Dim styleArialBold As New Documents.Style("ArialBold", Style.StyleType.Custom, "Arial", 9, Style.HorizontalAlignments.Justify, True, False, False, 0.1, 0.4)
+            Dim styleArialGrey As New Documents.Style("ArialGrey", Style.StyleType.Custom, "Arial", 7, Style.HorizontalAlignments.Justify, False, False, False, 0.3, 0, Color.LightGray)
+            Dim styleArialItalic As New Documents.Style("ArialItalic", Style.StyleType.Custom, "Arial", 6, Style.HorizontalAlignments.Justify, False, True, False, 0, 0)
             Me._document.Styles.AddRange(New Style() {styleCalibri, styleCalibriSmall, styleCalibriNumbers, styleCalibriBold, styleArial,
                                          styleArialBold, styleArialGrey, styleArialItalic, styleCalibriHeader, styleCalibriGrey})
 

@@ -54,17 +54,17 @@ Namespace Installations.Reports
 
     Private Sub AddDocumentStyles()
       ' CREATE STYLE 
-      Dim _style_plain As New Style("Calibri", Style.StyleType.Font, "Calibri", 8, Style.HorizontalAlignments.Left)
-      Dim _style_small As New Style("CalibriSmall", Style.StyleType.Font, "Calibri", 7, Style.HorizontalAlignments.Left)
-      Dim _style_numbers As New Style("CalibriNumbers", Style.StyleType.Font, "Calibri", 8, Style.HorizontalAlignments.Left, False, False, False, 0, 0.08)
-      Dim _style_bold As New Style("CalibriBold", Style.StyleType.Font, "Calibri", 8, Style.HorizontalAlignments.Left, True, False, False, 0.1, 0.4)
-      Dim _style_header As New Style("CalibriHeader", Style.StyleType.Font, "Calibri", 9, Style.HorizontalAlignments.Left, True)
-      Dim _style_grey As New Style("CalibriGrey", Style.StyleType.Font, "Calibri", 7, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Color.LightGray)
-      Dim _style_arial As New Style("Arial", Style.StyleType.Font, "Arial", 8, Style.HorizontalAlignments.Left, False, False, False, 0.1, 0.4)
+      Dim _style_plain As New Style("Calibri", Style.StyleType.Custom, "Calibri", 8, Style.HorizontalAlignments.Left)
+      Dim _style_small As New Style("CalibriSmall", Style.StyleType.Custom, "Calibri", 7, Style.HorizontalAlignments.Left)
+      Dim _style_numbers As New Style("CalibriNumbers", Style.StyleType.Custom, "Calibri", 8, Style.HorizontalAlignments.Left, False, False, False, 0, 0.08)
+      Dim _style_bold As New Style("CalibriBold", Style.StyleType.Custom, "Calibri", 8, Style.HorizontalAlignments.Left, True, False, False, 0.1, 0.4)
+      Dim _style_header As New Style("CalibriHeader", Style.StyleType.Custom, "Calibri", 9, Style.HorizontalAlignments.Left, True)
+      Dim _style_grey As New Style("CalibriGrey", Style.StyleType.Custom, "Calibri", 7, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Color.LightGray)
+      Dim _style_arial As New Style("Arial", Style.StyleType.Custom, "Arial", 8, Style.HorizontalAlignments.Left, False, False, False, 0.1, 0.4)
 
-      Dim _style_arial_bold As New Style("ArialBold", Style.StyleType.Font, "Arial", 9, Style.HorizontalAlignments.Left, True, False, False, 0.1, 0.4)
-      Dim _style_arial_grey As New Style("ArialGrey", Style.StyleType.Font, "Arial", 7, Style.HorizontalAlignments.Left, False, False, False, 0.3, 0, Color.LightGray)
-      Dim _style_arial_italic As New Style("ArialItalic", Style.StyleType.Font, "Arial", 6, Style.HorizontalAlignments.Left, False, True)
+      Dim _style_arial_bold As New Style("ArialBold", Style.StyleType.Custom, "Arial", 9, Style.HorizontalAlignments.Left, True, False, False, 0.1, 0.4)
+      Dim _style_arial_grey As New Style("ArialGrey", Style.StyleType.Custom, "Arial", 7, Style.HorizontalAlignments.Left, False, False, False, 0.3, 0, Color.LightGray)
+      Dim _style_arial_italic As New Style("ArialItalic", Style.StyleType.Custom, "Arial", 6, Style.HorizontalAlignments.Left, False, True)
 
       ' Every style declared above has to be listed here, or a later GetStyle with its name won't
       ' find it.
@@ -77,9 +77,9 @@ Namespace Installations.Reports
     Public Sub FillContent()
       Me.Content.Add(New Paragraph("Προσωπικό που απασχολήθηκε - Συνημμένος Πίνακας Ι", _document.GetStyle("CalibriHeader"), Style.HorizontalAlignments.Center))
       ' Empty paragraph used only as vertical spacing between the title and the table.
-      Me.Content.Add(New Paragraph("", _document.GetStyle("CalibriSmall"), Style.HorizontalAlignments.Unspecified))
+      Me.Content.Add(New Paragraph("", _document.GetStyle("CalibriSmall"), Style.HorizontalAlignments.Undefined))
       Me.Content.Add(GetPersonelTable)
-      Me.Content.Add(New Paragraph("", _document.GetStyle("CalibriSmall"), Style.HorizontalAlignments.Unspecified))
+      Me.Content.Add(New Paragraph("", _document.GetStyle("CalibriSmall"), Style.HorizontalAlignments.Undefined))
       Me.Content.Add(New Paragraph("Περιγραφή Υλικών & Εξαρτημάτων Ε.Η.Ε. - Συνημμένος Πίνακας ΙΙ", _document.GetStyle("CalibriHeader"), Style.HorizontalAlignments.Center))
       Me.Content.Add(GetMaterialsTable)
     End Sub
@@ -112,7 +112,7 @@ Namespace Installations.Reports
       Dim _cnt As Integer = 0
       For Each mat As YDKE_Material In _project.YDKE.Materials
         _cnt += 1
-        _table.AddCell("<b>" & _cnt.ToString & ".</b> " & mat.Name, _document.GetStyle("CalibriSmall"), Nothing, Style.HorizontalAlignments.Unspecified, Style.VerticalAlignments.Center, 1, 1, 0, 0.02, 0, 0, 0.05, 0.05, 0.05, 0.05)
+        _table.AddCell("<b>" & _cnt.ToString & ".</b> " & mat.Name, _document.GetStyle("CalibriSmall"), Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Center, 1, 1, 0, 0.02, 0, 0, 0.05, 0.05, 0.05, 0.05)
       Next
       Return _table
     End Function

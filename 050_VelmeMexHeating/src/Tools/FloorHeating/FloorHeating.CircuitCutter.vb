@@ -329,7 +329,7 @@ Namespace Tools.FloorHeating
                     ' The route takes the number of the circuit name. A number part of 7 gives
                     ' "UF7".
                     Dim pipeRouteName As String = $"UF{ .GetNumberPartOfName(name) }"
-                    Dim pr As New PipeRoute(project, Piping.Elements.PipeRoute.RouteTypes.Floor, pipeRouteName, circuit.FloorHeatingSystem.TubeModel, 5) With {
+                    Dim pr As New PipeRoute(project, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit, pipeRouteName, circuit.FloorHeatingSystem.TubeModel, 5) With {
                         .ModelSizing = circuit.PipeRoute.ModelSizing
                     }
                     ' Each piece's vertexes are reordered relative to the original circuit's first
