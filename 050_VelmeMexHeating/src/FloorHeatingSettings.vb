@@ -70,14 +70,14 @@ Partial Public Class FloorHeatingSettings : Implements DataTypes.ISerializable
 
             Dim result As New List(Of PipeDNToPLineRad)
             Dim dn As PEX_OD
-            dn = PEX_OD._10x1_1__mm : result.Add(New PipeDNToPLineRad(dn, 50 / 1000))
-            dn = PEX_OD._12x1_1__mm : result.Add(New PipeDNToPLineRad(dn, 60 / 1000))
-            dn = PEX_OD._14x2_0__mm : result.Add(New PipeDNToPLineRad(dn, 70 / 1000))
-            dn = PEX_OD._16x2_0__mm : result.Add(New PipeDNToPLineRad(dn, 150 / 1000))
-            dn = PEX_OD._18x2_0__mm : result.Add(New PipeDNToPLineRad(dn, 150 / 1000))
-            dn = PEX_OD._20x2_0__mm : result.Add(New PipeDNToPLineRad(dn, 200 / 1000))
-            dn = PEX_OD._25x2_3__mm : result.Add(New PipeDNToPLineRad(dn, 250 / 1000))
-            dn = PEX_OD._32x2_9__mm : result.Add(New PipeDNToPLineRad(dn, 250 / 1000))
+            dn = PEX_OD.Diam10 : result.Add(New PipeDNToPLineRad(dn, 50 / 1000))
+            dn = PEX_OD.Diam12 : result.Add(New PipeDNToPLineRad(dn, 60 / 1000))
+            dn = PEX_OD.Diam14 : result.Add(New PipeDNToPLineRad(dn, 70 / 1000))
+            dn = PEX_OD.Diam16 : result.Add(New PipeDNToPLineRad(dn, 150 / 1000))
+            dn = PEX_OD.Diam18 : result.Add(New PipeDNToPLineRad(dn, 150 / 1000))
+            dn = PEX_OD.Diam20 : result.Add(New PipeDNToPLineRad(dn, 200 / 1000))
+            dn = PEX_OD.Diam25 : result.Add(New PipeDNToPLineRad(dn, 250 / 1000))
+            dn = PEX_OD.Diam32 : result.Add(New PipeDNToPLineRad(dn, 250 / 1000))
             For Each pipeDN In result
                 currentUnits.UpdateObjectViewUnits(pipeDN)
             Next

@@ -144,7 +144,7 @@ Namespace Elements
                     FiguresGroup.AddFigures(vdUtil.Documents.AddXMark(Document.vdDoc, P1.TogPoint, 2, LineColor, LineWeight, _PenWidth.Value))
                     Dim Desc As vdText = Document.CreateText(True, Tag, P1.Polar(Angles.AngleUp, Chart.Axes.AxesValuesTextHeight).TogPoint,
                                                              Chart.Axes.AxesValuesTextHeight,
-                                                             0, PenColors.BlackColor, TextAlignmentLeft, TextAlignmentBottom)
+                                                             0, PenColors.Black, TextAlignmentLeft, TextAlignmentBottom)
                     FiguresGroup.AddFigure(Desc)
                 Case Types.ShortCircuitLine
                     ' Vertical line across the full axes height at the point's X; the point's Y is
@@ -159,7 +159,7 @@ Namespace Elements
                     Dim Pdesc As Geometry.Point = Pa3.Polar(AngleLeftUp, Chart.Axes.AxesValuesTextHeight)
                     Dim Desc As vdText = Document.CreateText(True, Tag, Pdesc.TogPoint,
                                                              Chart.Axes.AxesValuesTextHeight,
-                                                             0, PenColors.BlackColor, TextAlignmentRight, TextAlignmentTop)
+                                                             0, PenColors.Black, TextAlignmentRight, TextAlignmentTop)
                     ' Tag sits left of the line's foot and is turned 90° to run along the line.
                     Desc.Rotation = Angles.Angle90
                     FiguresGroup.AddFigure(Desc)

@@ -478,7 +478,7 @@ Public Class BlockDiagramWithRecursion
         Dim t1 As Point = tl.PolarDown(_BDS.IncomerHeight).PolarRight(BusbarHorizontalOverflow)
         Dim t2 As Point = t1.PolarRight(itemdata.Width - 2 * BusbarHorizontalOverflow)
 
-        Dim pl As vdPolyline = Document.CreatePline(True, PenColors.White, 0, "0", {tl.TogPoint, tr.TogPoint, br.TogPoint, bl.TogPoint}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, True, Nothing, Constants.LineTypes.Solid, 1, "")
+        Dim pl As vdPolyline = Document.CreatePline(True, PenColors.White, 0, "0", {tl.TogPoint, tr.TogPoint, br.TogPoint, bl.TogPoint}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, True, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, "")
         pl.FilletRadius(3)
         fg.AddFigure(pl)
 
@@ -486,7 +486,7 @@ Public Class BlockDiagramWithRecursion
         fg.AddFigure(Document.CreateText(True, pinakas.ShortName, tl.PolarUp(1).TogPoint, _BDS.TextHeight, 0, PenColors.Black, VectorDraw.Professional.Constants.VdConstHorJust.VdTextJustLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextJustBottom, "0", 0))
 
         ' Add HV/LV Bar
-        fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, BusBarThickness, "0", t1.TogPoint, t2.TogPoint, Constants.LineTypes.Solid))
+        fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, BusBarThickness, "0", t1.TogPoint, t2.TogPoint, Global.VelmeMex.Drawings.Constants.LineTypes.Solid))
 
         Dim s As String = GetPinakasVoltageAndMore(pinakas)
         fg.AddFigure(Document.CreateMultilineText(True, s, t1.TogPoint, TextH2, itemdata.Width, 0, PenColors.Magenta, VectorDraw.Professional.Constants.VdConstHorJust.VdTextJustLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextJustTop, "0"))
@@ -631,8 +631,8 @@ Public Class BlockDiagramWithRecursion
             Dim pTriangleEnd As gPoint = pLineEnd.Polar(0, BoxH / 4)
             Dim ptext As gPoint = pArrowEnd.Polar(3 * Math.PI / 2, TextH3 * 2)
 
-            fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", p0, pArrowEnd, Constants.LineTypes.Solid))
-            fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {pLineEnd, pArrowEnd, pTriangleEnd}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, False, Nothing, Constants.LineTypes.Solid, 1, ""))
+            fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", p0, pArrowEnd, Global.VelmeMex.Drawings.Constants.LineTypes.Solid))
+            fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {pLineEnd, pArrowEnd, pTriangleEnd}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, False, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, ""))
             Dim s As String = $"{_Strings.LocalizedString("ToTransformer")}: {trafo.ShortName}{vbCrLf}{_Strings.LocalizedString("ToSwitchBoard")}: {trafo.Pinakas.ShortName}"
             fg.AddFigure(Document.CreateMultilineText(True, s, ptext, TextH3, BoxW, 0, PenColors.Yellow, VectorDraw.Professional.Constants.VdConstHorJust.VdTextJustCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextJustBaseLine, "0"))
             Exit Sub
@@ -694,7 +694,7 @@ Public Class BlockDiagramWithRecursion
                         Dim t2 As Point = t1.Polar(0, BoxH / 4)
                         Dim ptext As Point = pp.Polar(Math.PI / 2, BoxH / 8 + TextH3)
                         Dim s1 As String = $"{_Strings.LocalizedString("FromSwitchBoard")}: {tr.ParentNode.ShortName}"
-                        fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {t1.TogPoint, pp.TogPoint, t2.TogPoint}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, False, Nothing, Constants.LineTypes.Solid, 1, ""))
+                        fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {t1.TogPoint, pp.TogPoint, t2.TogPoint}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, False, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, ""))
                         fg.AddFigure(Document.CreateMultilineText(True, s1, ptext.TogPoint, TextH3, BoxW, 0, PenColors.Yellow, VectorDraw.Professional.Constants.VdConstHorJust.VdTextJustCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextJustBottom, "0"))
                     End If
                 Case src.GetType Is GetType(Inverter)
@@ -727,7 +727,7 @@ Public Class BlockDiagramWithRecursion
     ''' along the cable, and the enabled values are listed to the right.
     ''' </summary>
     Private Sub AddCableBetweenNodes(fg As FiguresGroup, cable As VelmeMex.Electrical.Elements.Cable, p1 As Point, p2 As Point)
-        fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", p1.TogPoint, p2.TogPoint, Constants.LineTypes.Solid))
+        fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", p1.TogPoint, p2.TogPoint, Global.VelmeMex.Drawings.Constants.LineTypes.Solid))
         ' cable name , dU1
 
         Dim pt As Point = p1.Middle(p2).PolarLeft(TextH3)
@@ -803,7 +803,7 @@ Public Class BlockDiagramWithRecursion
             ' The next symbol starts below the busbar device, at its symbol height, where the sub
             ' busbar of BlockSubBusbarLength is centred.
             up = up.Polar(1.5 * Math.PI, GetMaterialSymbolHeight(BusBarMaterial.LibMaterial))
-            fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, BusBarThickness, "0", up.Polar(Math.PI, BlockSubBusbarLength / 2), up.Polar(0, BlockSubBusbarLength / 2), Constants.LineTypes.Solid))
+            fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, BusBarThickness, "0", up.Polar(Math.PI, BlockSubBusbarLength / 2), up.Polar(0, BlockSubBusbarLength / 2), Global.VelmeMex.Drawings.Constants.LineTypes.Solid))
         End If
 
         If Material IsNot Nothing Then
@@ -816,7 +816,7 @@ Public Class BlockDiagramWithRecursion
 
             ' GetMaterialSymbolHeight returns 0 when there is no symbol, so the line then starts
             ' at the connection point itself.
-            fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", up.Polar(1.5 * Math.PI, GetMaterialSymbolHeight(Material.LibMaterial)), LowerPoint.TogPoint, Constants.LineTypes.Solid))
+            fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", up.Polar(1.5 * Math.PI, GetMaterialSymbolHeight(Material.LibMaterial)), LowerPoint.TogPoint, Global.VelmeMex.Drawings.Constants.LineTypes.Solid))
         End If
 
     End Sub

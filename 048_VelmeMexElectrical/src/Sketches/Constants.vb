@@ -36,7 +36,7 @@ Public Class Constants
     ''' </summary>
     Public Shared ReadOnly Property LINE_COLOR As Drawings.Constants.PenColors
         Get
-            Return Drawings.Constants.PenColors.LightGray '249
+            Return Drawings.Constants.PenColors.LtGray '249
         End Get
     End Property
 

@@ -59,7 +59,7 @@ Namespace Sketches
 
             Public Shared ReadOnly Property LINE_COLOR As PenColors
                 Get
-                    Return PenColors.GreenYellow
+                    Return PenColors.Lime
                 End Get
             End Property
 

@@ -297,20 +297,20 @@ Namespace Sketches
             Dim BoxTopRight As Point = BoxTopLeft.PolarRight(itemdata.Width)
             Dim BoxDownRight As Point = BoxTopRight.PolarDown(itemdata.Height)
             Dim BoxDownLeft As Point = BoxTopLeft.PolarDown(itemdata.Height)
-            Dim BoxPline As vdPolyline = Document.CreatePline(True, Constants.PenColors.BLACK, 0.5, "0", {BoxTopLeft.TogPoint, BoxTopRight.TogPoint, BoxDownRight.TogPoint, BoxDownLeft.TogPoint}, , True)
+            Dim BoxPline As vdPolyline = Document.CreatePline(True, Global.VelmeMex.Drawings.Constants.PenColors.BLACK, 0.5, "0", {BoxTopLeft.TogPoint, BoxTopRight.TogPoint, BoxDownRight.TogPoint, BoxDownLeft.TogPoint}, , True)
             BoxPline.FilletRadius(1)
             fg.AddFigure(BoxPline)
 
-            Dim r1 As vdLine = Document.CreateLine(en:=True, vdColor:=Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(6).TogPoint, p2:=BoxTopRight.PolarDown(6).TogPoint)
+            Dim r1 As vdLine = Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(6).TogPoint, p2:=BoxTopRight.PolarDown(6).TogPoint)
             fg.AddFigure(r1)
 
-            Dim r2 As vdLine = Document.CreateLine(en:=True, vdColor:=Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(10).TogPoint, p2:=BoxTopRight.PolarDown(10).TogPoint)
+            Dim r2 As vdLine = Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(10).TogPoint, p2:=BoxTopRight.PolarDown(10).TogPoint)
             fg.AddFigure(r2)
 
-            Dim r3 As vdLine = Document.CreateLine(en:=True, vdColor:=Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(14).TogPoint, p2:=BoxTopRight.PolarDown(14).TogPoint)
+            Dim r3 As vdLine = Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(14).TogPoint, p2:=BoxTopRight.PolarDown(14).TogPoint)
             fg.AddFigure(r3)
 
-            Dim r4 As vdLine = Document.CreateLine(en:=True, vdColor:=Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(18).TogPoint, p2:=BoxTopRight.PolarDown(18).TogPoint)
+            Dim r4 As vdLine = Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=BoxTopLeft.PolarDown(18).TogPoint, p2:=BoxTopRight.PolarDown(18).TogPoint)
             fg.AddFigure(r4)
 
             Dim t1 As Point = BoxTopLeft.PolarDown(6).Middle(BoxTopRight.PolarDown(6))
@@ -318,10 +318,10 @@ Namespace Sketches
             Dim t3 As Point = BoxTopLeft.PolarDown(14).Middle(BoxTopRight.PolarDown(14))
             Dim t4 As Point = BoxTopLeft.PolarDown(18).Middle(BoxTopRight.PolarDown(18))
 
-            Dim r_vertical As vdLine = Document.CreateLine(en:=True, vdColor:=Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=t1.TogPoint, p2:=t4.TogPoint)
+            Dim r_vertical As vdLine = Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.BLACK, Dimensions:=0, Layer:="0", p1:=t1.TogPoint, p2:=t4.TogPoint)
             fg.AddFigure(r_vertical)
 
-            Dim NameText As vdText = Document.CreateText(True, Pinakas.ShortName, t1.TogPoint, TextH2, 0, Constants.PenColors.StandardColor)
+            Dim NameText As vdText = Document.CreateText(True, Pinakas.ShortName, t1.TogPoint, TextH2, 0, Global.VelmeMex.Drawings.Constants.PenColors.ByLayer)
             fg.AddFigure(NameText)
 
             Dim VoltsText As vdText = Document.CreateText(True, Pinakas.WorkingVoltage, BoxTopLeft.PolarDown(10).Middle(t2).TogPoint, TextH3)
@@ -355,14 +355,14 @@ Namespace Sketches
                 ' The label starts 2 × TextH3 below the stem's foot and wraps to BoxW.
                 Dim RatioTextLoc As gPoint = FirstLine1End2.Polar(VelmeMex.Math.Util.DToR(270), TextH3 * 2)
                 '---- 1. Add First Line
-                Dim Line1 As vdLine = Document.CreateLine(True, Constants.PenColors.RED, 0, "0", FirstLine1End1, FirstLine1End2)
+                Dim Line1 As vdLine = Document.CreateLine(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", FirstLine1End1, FirstLine1End2)
                 fg.AddFigure(Line1)
                 '---- 2. Add Arc
-                Dim Arc1 As vdPolyline = Document.CreatePline(en:=True, vdColor:=Constants.PenColors.RED, Dimensions:=0, Layer:="0", pnt:={P1S2Arc1End1, FirstLine1End2, P1S2Arc1End2})
+                Dim Arc1 As vdPolyline = Document.CreatePline(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.RED, Dimensions:=0, Layer:="0", pnt:={P1S2Arc1End1, FirstLine1End2, P1S2Arc1End2})
                 fg.AddFigure(Arc1)
                 '----- 3. Add Text
                 Dim RatioTextContent As String = _Strings.LocalizedString("ToTransformerSet") & ": " & trafo.ShortName & vbCrLf & _Strings.LocalizedString("ToDistributionSwitchBoard") & ": " & trafo.Pinakas.ShortName
-                Dim RatioText As vdMText = Document.CreateMultilineText(True, RatioTextContent, RatioTextLoc, TextH3, BoxW, , Constants.PenColors.RED)
+                Dim RatioText As vdMText = Document.CreateMultilineText(True, RatioTextContent, RatioTextLoc, TextH3, BoxW, , Global.VelmeMex.Drawings.Constants.PenColors.RED)
                 fg.AddFigure(RatioText)
             Else
                 Dim tags As New Dictionary(Of String, String) From {
@@ -447,22 +447,22 @@ Namespace Sketches
             Dim circ2 As Point = p2a.PolarDown(1)
             Dim circ3 As Point = p2a.PolarRight(2)
 
-            fg.AddFigure(Document.CreatePline(True, Constants.PenColors.RED, 0, "0", {circ1.TogPoint, circ2.TogPoint, circ3.TogPoint, circ1.TogPoint}))
+            fg.AddFigure(Document.CreatePline(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", {circ1.TogPoint, circ2.TogPoint, circ3.TogPoint, circ1.TogPoint}))
 
             Dim p3p4 As Point = P2.Middle(p3)
             ' A second triangle at the middle of the last drop into P2 points down.
             Dim circ1_ As Point = p3p4.PolarLeft(1)
             Dim circ2_ As Point = p3p4.PolarRight(1)
             Dim circ3_ As Point = p3p4.PolarDown(2)
-            fg.AddFigure(Document.CreatePline(True, Constants.PenColors.RED, 0, "0", {circ1_.TogPoint, circ2_.TogPoint, circ3_.TogPoint, circ1_.TogPoint}))
-            fg.AddFigure(Document.CreatePline(True, Constants.PenColors.RED, 0, "0", {p1.TogPoint, p1a.TogPoint, p3a.TogPoint, p4.TogPoint, p3.TogPoint, P2.TogPoint}))
+            fg.AddFigure(Document.CreatePline(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", {circ1_.TogPoint, circ2_.TogPoint, circ3_.TogPoint, circ1_.TogPoint}))
+            fg.AddFigure(Document.CreatePline(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", {p1.TogPoint, p1a.TogPoint, p3a.TogPoint, p4.TogPoint, p3.TogPoint, P2.TogPoint}))
 
             ' With no cable only the route and markers are drawn. The label is the cable form,
             ' then length and voltage drop. It is placed at p3c and rotated 90° so it reads upward
             ' along the vertical run.
             If cable IsNot Nothing Then
                 Dim cableEf As String = $"{cable.Form}{vbCrLf}L = {cable.Length:N2} m  ΔU = {cable.DU:N2} %"
-                Dim text As vdMText = Document.CreateMultilineText(True, cableEf, p3c.TogPoint, TextH3, 200, 0, Constants.PenColors.MAGENTA, VectorDraw.Professional.Constants.VdConstHorJust.vdHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.vdVerCentered)
+                Dim text As vdMText = Document.CreateMultilineText(True, cableEf, p3c.TogPoint, TextH3, 200, 0, Global.VelmeMex.Drawings.Constants.PenColors.MAGENTA, VectorDraw.Professional.Constants.VdConstHorJust.vdHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.vdVerCentered)
                 text.Rotation = VelmeMex.Math.Util.DToR(90)
                 text.Update()
                 fg.AddFigure(text)
@@ -482,14 +482,14 @@ Namespace Sketches
             Dim circ2 As Point = p2a.PolarDown(1)
             Dim circ3 As Point = p2a.PolarRight(2)
 
-            fg.AddFigure(Document.CreatePline(True, Constants.PenColors.RED, 0, "0", {circ1.TogPoint, circ2.TogPoint, circ3.TogPoint, circ1.TogPoint}))
+            fg.AddFigure(Document.CreatePline(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", {circ1.TogPoint, circ2.TogPoint, circ3.TogPoint, circ1.TogPoint}))
 
             Dim p3p4 As Point = P2.Middle(p3)
             Dim circ1_ As Point = p3p4.PolarLeft(1)
             Dim circ2_ As Point = p3p4.PolarRight(1)
             Dim circ3_ As Point = p3p4.PolarDown(2)
-            fg.AddFigure(Document.CreatePline(True, Constants.PenColors.RED, 0, "0", {circ1_.TogPoint, circ2_.TogPoint, circ3_.TogPoint, circ1_.TogPoint}))
-            fg.AddFigure(Document.CreatePline(True, Constants.PenColors.RED, 0, "0", {p1.TogPoint, p1a.TogPoint, p1b.TogPoint, p4.TogPoint, p3.TogPoint, P2.TogPoint}))
+            fg.AddFigure(Document.CreatePline(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", {circ1_.TogPoint, circ2_.TogPoint, circ3_.TogPoint, circ1_.TogPoint}))
+            fg.AddFigure(Document.CreatePline(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", {p1.TogPoint, p1a.TogPoint, p1b.TogPoint, p4.TogPoint, p3.TogPoint, P2.TogPoint}))
         End Sub
 
         Public Function GetNodeTopLeft_Y(node As DistributionNode) As Double
@@ -561,7 +561,7 @@ Namespace Sketches
             Select Case ps
                 ' A user-defined size gets an outer frame at the page size plus an inner border
                 ' inset 10 on every side.
-                Case Constants.PaperSize.UserDefined
+                Case Global.VelmeMex.Drawings.Constants.PaperSize.Custom
                     FormW = _ERS.PageWidth
                     FormH = _ERS.PageHeight
                     Dim rctg As New vdRect(Document.vdDoc, New gPoint(0, 0), FormW, FormH, 0)
@@ -589,10 +589,10 @@ Namespace Sketches
             ' order. With 20 and 40 the lines sit at 20, 60 and 100. A floor listed twice makes
             ' Add throw.
             For Each fl As Floor In _Project.Building.Floors_SortedByElevation
-                Document.CreateLine(en:=True, vdColor:=Constants.PenColors.StandardColor, wl:=1, Layer:="EPIPEDA", p1:=StartPoint, p2:=EndPoint)
+                Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.ByLayer, wl:=1, Layer:="EPIPEDA", p1:=StartPoint, p2:=EndPoint)
                 ' The name is right-justified 1 above the line's start, so it ends where the line
                 ' begins.
-                Document.CreateText(True, fl.NameAndElevation, StartPoint.Polar(Math.PI * 0.5, 1), _ERS.LevelNameTextHeight, 0, Constants.PenColors.StandardColor, VectorDraw.Professional.Constants.VdConstHorJust.vdHorRight, VectorDraw.Professional.Constants.VdConstVerJust.vdVerCentered, "EPIPEDA")
+                Document.CreateText(True, fl.NameAndElevation, StartPoint.Polar(Math.PI * 0.5, 1), _ERS.LevelNameTextHeight, 0, Global.VelmeMex.Drawings.Constants.PenColors.ByLayer, VectorDraw.Professional.Constants.VdConstHorJust.vdHorRight, VectorDraw.Professional.Constants.VdConstVerJust.vdVerCentered, "EPIPEDA")
                 Points.Add(fl, New TSystem.Tuple(Of gPoint, gPoint)(StartPoint, EndPoint))
                 StartPoint = StartPoint.Polar(Math.PI * 0.5, Dy_Bet_Level)
                 EndPoint = EndPoint.Polar(Math.PI * 0.5, Dy_Bet_Level)

@@ -198,16 +198,16 @@ Public Class Singleline
             ' one at the connection point and one shifted by the coupler width.
             Dim p0 = s.ConnectionPoint.Polar(System.Math.PI, BusbarHorizontalOverflow)
             Dim p00 = s.ConnectionPoint.Polar(0, BusbarHorizontalOverflow)
-            _Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, CSng(BusBarThickness), "ONE_LINE", p0, p00)
+            _Doc.CreateLine(True, PenColors.ByBlock, CSng(BusBarThickness), "ONE_LINE", p0, p00)
 
             p0 = p0.Polar(0, s.CoupleHorizontalDistance)
             p00 = p00.Polar(0, s.CoupleHorizontalDistance)
-            _Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, CSng(BusBarThickness), "ONE_LINE", p0, p00)
-            _Doc.CreateCircle(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", s.BusbarSecondPoint, ConnectionCircleRadious, True)
+            _Doc.CreateLine(True, PenColors.ByBlock, CSng(BusBarThickness), "ONE_LINE", p0, p00)
+            _Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", s.BusbarSecondPoint, ConnectionCircleRadious, True)
         Else
             Dim p0 = s.ConnectionPoint.Polar(System.Math.PI, s.Left)
             Dim p00 = s.ConnectionPoint.Polar(0, s.Right)
-            _Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, CSng(BusBarThickness), "ONE_LINE", p0, p00)
+            _Doc.CreateLine(True, PenColors.ByBlock, CSng(BusBarThickness), "ONE_LINE", p0, p00)
         End If
     End Sub
     Public Sub DrawCircuit(c As Circuit)
@@ -222,7 +222,7 @@ Public Class Singleline
         ' The preview bar extends at least 5 units on each side of the circuit connection.
         Dim p0 = cs.ConnectionPoint.Polar(System.Math.PI, System.Math.Max(cs.Left, 5))
         Dim p00 = cs.ConnectionPoint.Polar(0, System.Math.Max(cs.Right, 5))
-        _Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, CSng(BusBarThickness), "ONE_LINE", p0, p00)
+        _Doc.CreateLine(True, PenColors.ByBlock, CSng(BusBarThickness), "ONE_LINE", p0, p00)
 
         If c.IsOnSubBusBar Then
             Dim ptest1 As gPoint
@@ -237,7 +237,7 @@ Public Class Singleline
                 ptest1 = cs.ConnectionPoint.Polar(HalfPI, BusbarVerticalOffest).Polar(System.Math.PI, 15)
                 ptest2 = cs.ConnectionPoint.Polar(HalfPI, BusbarVerticalOffest).Polar(0, 15)
             End If
-            _Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, CSng(BusBarThickness), "ONE_LINE", ptest1, ptest2)
+            _Doc.CreateLine(True, PenColors.ByBlock, CSng(BusBarThickness), "ONE_LINE", ptest1, ptest2)
         End If
     End Sub
     Public Sub DrawLibFeeder(f As Feeder)
@@ -245,7 +245,7 @@ Public Class Singleline
         Dim cs As SingleLineSketch = Me.GetLibFeederScketch(f)
         Dim p0 = cs.ConnectionPoint.Polar(System.Math.PI, System.Math.Abs(cs.Left))
         Dim p00 = cs.ConnectionPoint.Polar(0, cs.Right)
-        _Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, CSng(BusBarThickness), "ONE_LINE", p0, p00)
+        _Doc.CreateLine(True, PenColors.ByBlock, CSng(BusBarThickness), "ONE_LINE", p0, p00)
     End Sub
     Public Sub DrawSwitchgearMaterial(ByVal m As SwitchgearMaterial)
         _Doc.ClearEntities()
@@ -295,7 +295,7 @@ Public Class Singleline
             bGroup.AddSubGroup(Me.GetCircuitSketch(b.Pinakas.IncomerCircuit, 0, True))
         Else
             'add connection circle
-            bGroup.AddFigure(_Doc.CreateCircle(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p0, ConnectionCircleRadious, True))
+            bGroup.AddFigure(_Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", p0, ConnectionCircleRadious, True))
             'add subbusbar element materials
             Dim subGroups As List(Of FiguresGroup) = GetMaterialCollectionFigures(b.Materials, p0, p1)
             MaterialsBB = FiguresGroup.GetBoundingBox(subGroups)
@@ -316,7 +316,7 @@ Public Class Singleline
                 ' The coupler frame goes down CouplerHeight, right by at least CouplerBottomLength
                 ' or the material width, and back up. Its top-right corner becomes the second bar
                 ' point.
-                bGroup.AddFigure(_Doc.CreatePline(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", New gPoint() {p1, p00, p000, p001}, Polyline.ClosedFlagArgument.Open))
+                bGroup.AddFigure(_Doc.CreatePline(True, PenColors.ByBlock, 0, "ONE_LINE", New gPoint() {p1, p00, p000, p001}, Polyline.ClosedFlagArgument.Open))
                 bGroup.BusbarSecondPoint = p001
 
                 Dim p0012 = p001.Polar(0, CouplerLeftOffset)
@@ -381,7 +381,7 @@ Public Class Singleline
         Dim pEnd As New gPoint(0, -Me.MainCircuitMaxHeight)         'circuit end vertical point
         Dim p1 As gPoint = New gPoint(p0)                           'vertical point on bus
         _Doc.AddLayer("ONE_LINE")
-        cGroup.AddFigure(_Doc.CreateCircle(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1, ConnectionCircleRadious, True))
+        cGroup.AddFigure(_Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", p1, ConnectionCircleRadious, True))
         Dim materialGroups As List(Of FiguresGroup) = GetMaterialCollectionFigures(c.Materials, p0, p1)
         Dim MaterialsBB As VectorDraw.Geometry.Box = FiguresGroup.GetBoundingBox(materialGroups)
         cGroup.AddSubGroups(materialGroups)
@@ -391,11 +391,11 @@ Public Class Singleline
             ' The circuit line is drawn only when the materials stop above pEnd. A stack that
             ' already reaches or passes the end gets no line.
             If System.Math.Abs(p1.y) < System.Math.Abs(pEnd.y) Then
-                cGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1, pEnd))
+                cGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", p1, pEnd))
                 If c.Load.LoadType = LoadTypes.Motor AndAlso c.Load.StarterIndex = Starters.StarDelta Then 'add middle wire
                     ' A star-delta motor has a second wire 35 units right of the axis. Its
                     ' terminal block and second cable use the same 35-unit offset.
-                    cGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1.Polar(0, 35), pEnd.Polar(0, 35)))
+                    cGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", p1.Polar(0, 35), pEnd.Polar(0, 35)))
                 End If
             End If
 
@@ -415,7 +415,7 @@ Public Class Singleline
                     Dim S = c.Materials.LastItem.NoOfElementsInSubBusbar - 1
                     For i As Integer = 1 To S Step 1
                         Dim D = c.Materials.LastItem.DistanceBetweenElements
-                        cGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1.Polar(0, D * i), pEnd.Polar(0, D * i)))
+                        cGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", p1.Polar(0, D * i), pEnd.Polar(0, D * i)))
                         cGroup.AddFigure(_Doc.InsertBlock(_TerminaBlock, pEnd.Polar(3 * HalfPI, TerminalRadious).Polar(0, D * i), 0, 1, "0", "", c.Load.AttributesTerminals, True))
                     Next
                 End If
@@ -435,8 +435,8 @@ Public Class Singleline
                     changeOverIncomerTopPoint = p1.Polar(0, 35)
                 End If
                 If c.Pinakas.HasExtraSourceConnectedByDisconnectorSwitch Then
-                    cGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1, p1.Polar(0, 35)))
-                    cGroup.AddFigure(_Doc.CreateCircle(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1, ConnectionCircleRadious / 2, True))
+                    cGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", p1, p1.Polar(0, 35)))
+                    cGroup.AddFigure(_Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", p1, ConnectionCircleRadious / 2, True))
                 End If
                 Dim changeOverIncomer As Circuit = Nothing
                 For Each extraSource In c.Pinakas.ExtraSources
@@ -451,7 +451,7 @@ Public Class Singleline
                     cGroup.AddSubGroups(GetMaterialCollectionFigures(changeOverIncomer.Materials, changeOverIncomerTopPoint, p1))
                     ' The second incomer line runs from the stack bottom diagonally to the
                     ' terminal 35 units right of pEnd.
-                    cGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1, pEnd.Polar(0, 35)))
+                    cGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", p1, pEnd.Polar(0, 35)))
                     cGroup.AddFigure(_Doc.InsertBlock(_TerminaBlock, pEnd.Polar(3 * HalfPI, TerminalRadious).Polar(0, 35), 0, 1,
                                                       "0", "", c.Load.AttributesSecondIncomerTerminals, True))
                 End If
@@ -506,7 +506,7 @@ Public Class Singleline
             End If
         End If
         If DebugMode Then
-            cGroup.AddFigure(_Doc.CreateRectangle(True, "0", PenColors.VdBlack, cGroup.GetBoundingBox.LowerRight.Polar(System.Math.PI, cGroup.GetBoundingBox.Width), cGroup.GetBoundingBox.Width, cGroup.GetBoundingBox.Height))
+            cGroup.AddFigure(_Doc.CreateRectangle(True, "0", PenColors.Black, cGroup.GetBoundingBox.LowerRight.Polar(System.Math.PI, cGroup.GetBoundingBox.Width), cGroup.GetBoundingBox.Width, cGroup.GetBoundingBox.Height))
         End If
 
         Return cGroup
@@ -800,13 +800,13 @@ Public Class Singleline
         Dim p1 As New gPoint(0, 0)
         'draw lines and block terminations
         _Doc.AddLayer("ONE_LINE")
-        fGroup.AddFigure(_Doc.CreateCircle(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p0, ConnectionCircleRadious, True))
+        fGroup.AddFigure(_Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", p0, ConnectionCircleRadious, True))
         Dim materialGroups As List(Of FiguresGroup) = GetFeederMaterialsFigures(f, p0, p1)
         Dim materialsBB As VectorDraw.Geometry.Box = FiguresGroup.GetBoundingBox(materialGroups)
         fGroup.AddSubGroups(materialGroups)
         ' Feeders containing an SPD end at their material stack, with no line or termination.
         If Not f.ContainsSPD Then
-            If System.Math.Abs(p1.y) < System.Math.Abs(pEnd.y) Then fGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", p1, pEnd))
+            If System.Math.Abs(p1.y) < System.Math.Abs(pEnd.y) Then fGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", p1, pEnd))
             ' Feeders in the medium-voltage library category end in a cable end box. Others get
             ' terminals labelled by phase count, three-phase "L1,L2,L3,N,PE" and otherwise
             ' "L1,N,PE".
@@ -931,9 +931,9 @@ Public Class Singleline
                 Dim newNo = String.Format("{0}.{1}", m.Attribute1, i + 1)
                 GetSwitchgearMaterialvdInsert(mGroup, q, newNo)
                 Const radOfDonut As Single = 1
-                mGroup.AddFigure((_Doc.CreateDonutToDocument(True, "ONE_LINE", q.Polar(System.Math.PI, DistanceBetween), radOfDonut, PenColors.VdDefaultBYBLOCK)))
+                mGroup.AddFigure((_Doc.CreateDonutToDocument(True, "ONE_LINE", q.Polar(System.Math.PI, DistanceBetween), radOfDonut, PenColors.ByBlock)))
             Next
-            mGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", insertionPoint, q))
+            mGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", insertionPoint, q))
         End If
         If ShowMCCBSetings AndAlso m.ApplicationField = ApplicationsField.OverCurrentProtection AndAlso
             (m.ProtectiveDevice = ProtectiveDeviceTypes.MCCB Or m.ProtectiveDevice = ProtectiveDeviceTypes.ACB) Then
@@ -1833,27 +1833,27 @@ Public Class Singleline
             ' set.
             If Application.Current.Id = 21 And _Pinakas.IkWriteToBusbarFlag Then v = v & String.Format(" Ik={0:N1}kA", _Pinakas.Ik)
             Dim voltText As gPoint = startPt.Polar(HalfPI, 2.5)
-            bGroup.AddFigure(_Doc.CreateText(True, v, voltText, 3, 0, PenColors.VdDefaultBYBLOCK))
+            bGroup.AddFigure(_Doc.CreateText(True, v, voltText, 3, 0, PenColors.ByBlock))
         End If
         If b.IsCoupler AndAlso Not AddStartArrows Then
-            bGroup.AddFigure(_Doc.CreateCircle(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", bGroup.BusbarSecondPoint, ConnectionCircleRadious, True))
+            bGroup.AddFigure(_Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", bGroup.BusbarSecondPoint, ConnectionCircleRadious, True))
         ElseIf Not b.IsCoupler AndAlso Not b.IsMainBusBar AndAlso b.BusBarElements.Count = 0 AndAlso Me.ShowEmptySubBusbars Then
             ' An empty sub-busbar shown on its own gets a connection circle just below its
             ' materials, where its first circuit would attach.
-            bGroup.AddFigure(_Doc.CreateCircle(True, PenColors.VdDefaultBYBLOCK, 0, "ONE_LINE", New gPoint(bGroup.ConnectionPoint.x, bGroup.MaterialsBB.Bottom - ConnectionCircleRadious), ConnectionCircleRadious, True))
+            bGroup.AddFigure(_Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", New gPoint(bGroup.ConnectionPoint.x, bGroup.MaterialsBB.Bottom - ConnectionCircleRadious), ConnectionCircleRadious, True))
         End If
-        bGroup.AddFigure(_Doc.CreateLine(True, PenColors.VdDefaultBYBLOCK, CSng(Me.BusBarThickness), "ONE_LINE", startPt, endPt))
+        bGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, CSng(Me.BusBarThickness), "ONE_LINE", startPt, endPt))
         If AddStartArrows Then
             ' Arrowheads are two 4-unit strokes at +/-135 degrees from the bar end. The polylines
             ' are created in the document but not added to bGroup.
             Dim p00 = startPt.Polar(2.35619449019234500E+000, 4)
             Dim p01 = startPt.Polar(-2.35619449019234500E+000, 4)
-            Document.CreatePline(True, PenColors.VdDefaultBYBLOCK, CSng(Me.BusBarThickness), "ONE_LINE", New gPoint() {p00, startPt, p01})
+            Document.CreatePline(True, PenColors.ByBlock, CSng(Me.BusBarThickness), "ONE_LINE", New gPoint() {p00, startPt, p01})
         End If
         If AddEndArrows Then
             Dim p00 = endPt.Polar(2.35619449019234500E+000, 4)
             Dim p01 = endPt.Polar(-2.35619449019234500E+000, 4)
-            Document.CreatePline(True, PenColors.VdDefaultBYBLOCK, CSng(Me.BusBarThickness), "ONE_LINE", New gPoint() {p00, endPt, p01})
+            Document.CreatePline(True, PenColors.ByBlock, CSng(Me.BusBarThickness), "ONE_LINE", New gPoint() {p00, endPt, p01})
         End If
     End Sub
     Private Sub RemoveHidden(ByVal BarElementsToDraw As IList(Of BusbarElement))

@@ -1567,7 +1567,7 @@ Namespace Elements
             If status <> ConnectionPoint.Status.Free OrElse SupplyPipe Is Nothing Then
                 If SupplyConnectionPoint IsNot Nothing Then
                     supplyPoint = New ConnectionPoint(SupplyConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HotInputSupply,
-                        Piping.Products.ModelConnection.Directions.Directional_Up, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
+                        Piping.Products.ModelConnection.Directions.Up, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
                 End If
             End If
 
@@ -1576,7 +1576,7 @@ Namespace Elements
             If status <> ConnectionPoint.Status.Free OrElse ReturnPipe Is Nothing Then
                 If ReturnConnectionPoint IsNot Nothing Then
                     returnPoint = New ConnectionPoint(ReturnConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HotOutputReturn,
-                        Piping.Products.ModelConnection.Directions.Directional_Down, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
+                        Piping.Products.ModelConnection.Directions.Down, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
                 End If
             End If
 
@@ -2185,7 +2185,7 @@ Namespace Elements
                 Dim lineF As New Line(fP, tP)
                 lineF.AddZ(Floor.Elevation)
 
-                fromConnectionPort = New Piping.Products.ConnectionPort(lineF, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Directional_Up,
+                fromConnectionPort = New Piping.Products.ConnectionPort(lineF, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Up,
                                                                                 Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HotInputSupply,
                                                                                 System.Drawing.Color.Red, "", Nothing, Nothing, 0.08)
 
@@ -2199,7 +2199,7 @@ Namespace Elements
                 Dim lineT As New Line(fP, tP)
                 lineT.AddZ(Floor.Elevation)
 
-                toConnectionPort = New Piping.Products.ConnectionPort(lineT, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Directional_Down,
+                toConnectionPort = New Piping.Products.ConnectionPort(lineT, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Down,
                                                                                 Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HotOutputReturn,
                                                                                 System.Drawing.Color.Blue, "", fromConnectionPort, Nothing, 0.08)
 

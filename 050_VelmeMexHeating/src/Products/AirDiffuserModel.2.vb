@@ -467,7 +467,7 @@ Namespace Products
                 ' Front and back spigots are centred on half the plenum depth. Every other side
                 ' uses half the instance's plenum height.
                 Select Case plenumSide
-                    Case Sides.Front, Sides.Back
+                    Case Sides.Front, Sides.Rear
                         plenumD = PLENUM_D / 2
                     Case Else
                         plenumD = plenumHeight / 2
@@ -476,7 +476,7 @@ Namespace Products
                 For i = 1 To noOfSpigots
                     Dim p As New ModelConnection(plenumSide, _Xstart + (i - 1) * spigotDistance, plenumD, 50, spigotD)
                     Dim oLine As Line = p.GetVectorOnSurface(Center, 0, PLENUM_L / 1000, PLENUM_D / 1000, plenumZCenter / 1000, direction)
-                    Dim additionalSides As List(Of ModelConnection.Sides) = {Sides.Upper, Sides.Lateral_Left, Sides.Lateral_Right, Sides.Lower}.ToList
+                    Dim additionalSides As List(Of ModelConnection.Sides) = {Sides.Upper, Sides.Left, Sides.Right, Sides.Bottom}.ToList
                     ' Ports on these sides are lifted by the face plus damper height so they start
                     ' at the plenum base rather than at Center's Z of 0. Front and back are not
                     ' lifted.
@@ -518,7 +518,7 @@ Namespace Products
                     Dim l As Double = If(AirDiffuserTable.PlenumShape = ShapeGeometry.Rectangular, PLENUM_L / 1000, PLENUM_Diam / 1000)
                     Dim d As Double = If(AirDiffuserTable.PlenumShape = ShapeGeometry.Rectangular, PLENUM_D / 1000, PLENUM_Diam / 1000)
                     Dim oLine As Line = connection.GetVectorOnSurface(Center, 0, l, d, PlenumZCenter / 1000, direction)
-                    Dim additionalSides As List(Of ModelConnection.Sides) = {Sides.Upper, Sides.Lateral_Left, Sides.Lateral_Right, Sides.Lower}.ToList
+                    Dim additionalSides As List(Of ModelConnection.Sides) = {Sides.Upper, Sides.Left, Sides.Right, Sides.Bottom}.ToList
                     If additionalSides.Contains(connection.Side) Then oLine.AddZ((Me.STOMIO_H + Me.DUMPER_H) / 1000)
                     Dim connectionName As String = If(direction = Directions.Incoming, "In", "Out") + "Spigots." + indexOfConnection.ToString
                     port.Add(New ConnectionPort(oLine, connection, direction, ConnectionPort.ConnectionTypes.single_port, fluidType, SpigotColor, connectionName))

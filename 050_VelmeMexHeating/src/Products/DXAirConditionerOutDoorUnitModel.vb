@@ -401,8 +401,8 @@ Namespace Products
         ''' <remarks></remarks>
         Private _OU_LiquidPort As New Piping.Products.ModelConnection(
             Piping.Products.ModelConnection.Sides.Top,
-            150, 110, 34, 3, Piping.Products.ModelConnection.PipeDNViewUnits.Dso,
-            Piping.Products.ModelConnection.TypeOfThread.External)
+            150, 110, 34, 3, Piping.Products.ModelConnection.PipeDNViewUnits.FreonPipe,
+            Piping.Products.ModelConnection.TypeOfThread.Male)
 
         ''' <summary>
         ''' Dış Ünite Gaz bağlantı noktası (Gas)
@@ -410,8 +410,8 @@ Namespace Products
         ''' <remarks></remarks>
         Private _OU_GasPort As New Piping.Products.ModelConnection(
             Piping.Products.ModelConnection.Sides.Top,
-            150, 170, 34, 5, Piping.Products.ModelConnection.PipeDNViewUnits.Dso,
-            Piping.Products.ModelConnection.TypeOfThread.External)
+            150, 170, 34, 5, Piping.Products.ModelConnection.PipeDNViewUnits.FreonPipe,
+            Piping.Products.ModelConnection.TypeOfThread.Male)
 
 
         Public Property OU_LiquidPort1 As Piping.Products.ModelConnection

@@ -14,7 +14,7 @@ Public Class ExpansionTankModel
     ''' <summary>
     ''' Port1 starts with an unassigned side and zero offsets.
     ''' </summary>
-    Private _Port1 As New ModelConnection(ModelConnection.Sides.Side_unassigned, 0, 0, 0, 5)
+    Private _Port1 As New ModelConnection(ModelConnection.Sides.None, 0, 0, 0, 5)
     ''' <summary>
     ''' The format strings set display decimals: N1 shows one decimal, and KG with N2 shows two.
     ''' </summary>

@@ -225,10 +225,10 @@ Public Class HRVModel
 	''' Right-side ports are SA at 110 and RA at 400, and left-side ports mirror them with EA at 110
 	''' and OA at 400. The plan sketch reads these X values to place labels and arrows.
 	''' </summary>
-	Private _RightSAOutlet As New ModelConnection(ModelConnection.Sides.Right, 110, 149, 84, 100, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.IT)
-	Private _RightRAInlet As New ModelConnection(ModelConnection.Sides.Right, 400, 149, 84, 100, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.IT)
-	Private _LeftOAInlet As New ModelConnection(ModelConnection.Sides.Left, 400, 149, 84, 100, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.IT)
-	Private _LeftEAoutlet As New ModelConnection(ModelConnection.Sides.Left, 110, 149, 84, 100, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.IT)
+	Private _RightSAOutlet As New ModelConnection(ModelConnection.Sides.Right, 110, 149, 84, 100, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
+	Private _RightRAInlet As New ModelConnection(ModelConnection.Sides.Right, 400, 149, 84, 100, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
+	Private _LeftOAInlet As New ModelConnection(ModelConnection.Sides.Left, 400, 149, 84, 100, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
+	Private _LeftEAoutlet As New ModelConnection(ModelConnection.Sides.Left, 110, 149, 84, 100, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
 
 	'-- connection ports --'
 

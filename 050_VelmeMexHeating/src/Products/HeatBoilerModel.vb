@@ -69,10 +69,10 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
     ''' The water ports sit on opposite sides, inlet east and outlet west. Their pipe sizes use the
     ''' system unit, while the flue port's DN is in millimetres.
     ''' </summary>
-    Private _WaterInlet As New ModelConnection(Side:=ModelConnection.Sides.East, D1:=300, D2:=400, D3:=50, DN:=10, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.SystemUnit, TypeOfThread:=ModelConnection.TypeOfThread.Male)
-    Private _WaterOutlet As New ModelConnection(Side:=ModelConnection.Sides.West, D1:=300, D2:=400, D3:=50, DN:=10, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.SystemUnit, TypeOfThread:=ModelConnection.TypeOfThread.Male)
-    Private _FlueGasOutlet As New ModelConnection(Side:=ModelConnection.Sides.East, D1:=500, D2:=800, D3:=34, DN:=160, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.mm, TypeOfThread:=ModelConnection.TypeOfThread.None)
-    Private _DrainInOut As New ModelConnection(Side:=ModelConnection.Sides.East, D1:=150, D2:=250, D3:=34, DN:=5, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.SystemUnit, TypeOfThread:=ModelConnection.TypeOfThread.Male)
+    Private _WaterInlet As New ModelConnection(Side:=ModelConnection.Sides.Right, D1:=300, D2:=400, D3:=50, DN:=10, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.ISO_228, TypeOfThread:=ModelConnection.TypeOfThread.Male)
+    Private _WaterOutlet As New ModelConnection(Side:=ModelConnection.Sides.Left, D1:=300, D2:=400, D3:=50, DN:=10, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.ISO_228, TypeOfThread:=ModelConnection.TypeOfThread.Male)
+    Private _FlueGasOutlet As New ModelConnection(Side:=ModelConnection.Sides.Right, D1:=500, D2:=800, D3:=34, DN:=160, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.Millimeters, TypeOfThread:=ModelConnection.TypeOfThread.None)
+    Private _DrainInOut As New ModelConnection(Side:=ModelConnection.Sides.Right, D1:=150, D2:=250, D3:=34, DN:=5, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.ISO_228, TypeOfThread:=ModelConnection.TypeOfThread.Male)
 
 #End Region
 

@@ -173,7 +173,7 @@ Public Class HeatPumpModel
     End Property
 
     Private _REFRIGERANT_PIPE_OU_Point As ModelConnection =
-        New ModelConnection(ModelConnection.Sides.Front, 150, 150, 34, 63, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.Female)
+        New ModelConnection(ModelConnection.Sides.Front, 150, 150, 34, 63, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
     Public Property FreonPort1() As ModelConnection
         Get
             Return _REFRIGERANT_PIPE_OU_Point
@@ -184,7 +184,7 @@ Public Class HeatPumpModel
     End Property
 
     Private _REFRIGERANT_PIPE_IU_Point As ModelConnection =
-        New ModelConnection(ModelConnection.Sides.Back, 150, 50, 34, 63, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.Female)
+        New ModelConnection(ModelConnection.Sides.Rear, 150, 50, 34, 63, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
     Public Property FreonPort2() As ModelConnection
         Get
             Return _REFRIGERANT_PIPE_IU_Point
@@ -596,7 +596,7 @@ Public Class HeatPumpModel
 
 #Region "Port1"
 
-    Private _WaterInlet As New ModelConnection(ModelConnection.Sides.Right, 150, 110, 34, 8, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.Female)
+    Private _WaterInlet As New ModelConnection(ModelConnection.Sides.Right, 150, 110, 34, 8, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
 
     Public Property Port1() As ModelConnection
         Get
@@ -638,7 +638,7 @@ Public Class HeatPumpModel
 
 #Region "Port2"
 
-    Private _WaterOutlet As New ModelConnection(ModelConnection.Sides.Right, 250, 110, 34, 8, ModelConnection.PipeDNViewUnits.DN, ModelConnection.TypeOfThread.Female)
+    Private _WaterOutlet As New ModelConnection(ModelConnection.Sides.Right, 250, 110, 34, 8, ModelConnection.PipeDNViewUnits.Flange, ModelConnection.TypeOfThread.Female)
 
     Public Property Port2() As ModelConnection
         Get

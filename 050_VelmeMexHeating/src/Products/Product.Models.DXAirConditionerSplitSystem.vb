@@ -544,9 +544,9 @@ Namespace Products
         ''' ConnectionPort properties read them on each call, so a replacement takes effect for
         ''' every port built afterwards.
         ''' </summary>
-        Private _OU_LiquidPort As ModelConnection = New ModelConnection(ModelConnection.Sides.RightSide,
+        Private _OU_LiquidPort As ModelConnection = New ModelConnection(ModelConnection.Sides.Right,
                                                                  150, 110, 34,
-                                                                 3, ModelConnection.PipeDNViewUnits.VDIDimensions,
+                                                                 3, ModelConnection.PipeDNViewUnits.FreonPipe,
                                                                  ModelConnection.TypeOfThread.cylindricalPipeThread)
 
         ''' <summary> Piping Connections for DX Air Conditioner Split System
@@ -563,9 +563,9 @@ Namespace Products
             End Set
         End Property
 
-        Private _OU_GasPort As ModelConnection = New ModelConnection(ModelConnection.Sides.RightSide,
+        Private _OU_GasPort As ModelConnection = New ModelConnection(ModelConnection.Sides.Right,
                                                                  150, 170, 34,
-                                                                 5, ModelConnection.PipeDNViewUnits.VDIDimensions,
+                                                                 5, ModelConnection.PipeDNViewUnits.FreonPipe,
                                                                  ModelConnection.TypeOfThread.cylindricalPipeThread)
 
         Public Property OU_GasPort2 As ModelConnection
@@ -577,9 +577,9 @@ Namespace Products
             End Set
         End Property
 
-        Private _IU_LiquidPort As ModelConnection = New ModelConnection(ModelConnection.Sides.LeftSide,
+        Private _IU_LiquidPort As ModelConnection = New ModelConnection(ModelConnection.Sides.Left,
                                                                  150, 110, 34,
-                                                                 3, ModelConnection.PipeDNViewUnits.VDIDimensions,
+                                                                 3, ModelConnection.PipeDNViewUnits.FreonPipe,
                                                                  ModelConnection.TypeOfThread.cylindricalPipeThread)
 
         ''' <summary> Piping Connections for DX Air Conditioner Split System
@@ -596,9 +596,9 @@ Namespace Products
             End Set
         End Property
 
-        Private _IU_GasPort As ModelConnection = New ModelConnection(ModelConnection.Sides.LeftSide,
+        Private _IU_GasPort As ModelConnection = New ModelConnection(ModelConnection.Sides.Left,
                                                                  250, 110, 34,
-                                                                 5, ModelConnection.PipeDNViewUnits.VDIDimensions,
+                                                                 5, ModelConnection.PipeDNViewUnits.FreonPipe,
                                                                  ModelConnection.TypeOfThread.cylindricalPipeThread)
 
         Public Property IU_GasPort2 As ModelConnection

@@ -310,7 +310,7 @@ Public Class RadiatorModel
         End Set
     End Property
 
-    Private _LeftWaterInlet As New ModelConnection(ModelConnection.Sides.Left, 50.0, 575.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric, ModelConnection.TypeOfThread.Female)
+    Private _LeftWaterInlet As New ModelConnection(ModelConnection.Sides.Left, 50.0, 575.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric_Thread, ModelConnection.TypeOfThread.Female)
     Public Property Port1 As ModelConnection
         Get
             Return Me._LeftWaterInlet
@@ -320,7 +320,7 @@ Public Class RadiatorModel
         End Set
     End Property
 
-    Private _LeftWaterOutlet As New ModelConnection(ModelConnection.Sides.Left, 50.0, 25.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric, ModelConnection.TypeOfThread.Female)
+    Private _LeftWaterOutlet As New ModelConnection(ModelConnection.Sides.Left, 50.0, 25.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric_Thread, ModelConnection.TypeOfThread.Female)
     Public Property Port2 As ModelConnection
         Get
             Return Me._LeftWaterOutlet
@@ -331,7 +331,7 @@ Public Class RadiatorModel
     End Property
 
 
-    Private _RightWaterInlet As New ModelConnection(ModelConnection.Sides.Right, 50.0, 575.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric, ModelConnection.TypeOfThread.Female)
+    Private _RightWaterInlet As New ModelConnection(ModelConnection.Sides.Right, 50.0, 575.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric_Thread, ModelConnection.TypeOfThread.Female)
     Public Property Port3 As ModelConnection
         Get
             Return Me._RightWaterInlet
@@ -342,7 +342,7 @@ Public Class RadiatorModel
     End Property
 
 
-    Private _RightWaterOutlet As New ModelConnection(ModelConnection.Sides.Right, 50.0, 25.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric, ModelConnection.TypeOfThread.Female)
+    Private _RightWaterOutlet As New ModelConnection(ModelConnection.Sides.Right, 50.0, 25.0, 5.0, 5, ModelConnection.PipeDNViewUnits.Metric_Thread, ModelConnection.TypeOfThread.Female)
     Public Property Port4 As ModelConnection
         Get
             Return Me._RightWaterOutlet
@@ -353,7 +353,7 @@ Public Class RadiatorModel
     End Property
 
 
-    Private _BottomWaterInlet As New ModelConnection(ModelConnection.Sides.Bottom, 275.0, 50.0, 5.0, 7, ModelConnection.PipeDNViewUnits.Metric, ModelConnection.TypeOfThread.Male)
+    Private _BottomWaterInlet As New ModelConnection(ModelConnection.Sides.Bottom, 275.0, 50.0, 5.0, 7, ModelConnection.PipeDNViewUnits.Metric_Thread, ModelConnection.TypeOfThread.Male)
     Public Property Port5 As ModelConnection
         Get
             Return Me._BottomWaterInlet
@@ -363,7 +363,7 @@ Public Class RadiatorModel
         End Set
     End Property
 
-    Private _BottomWaterOutlet As New ModelConnection(ModelConnection.Sides.Bottom, 325.0, 50.0, 5.0, 7, ModelConnection.PipeDNViewUnits.Metric, ModelConnection.TypeOfThread.Male)
+    Private _BottomWaterOutlet As New ModelConnection(ModelConnection.Sides.Bottom, 325.0, 50.0, 5.0, 7, ModelConnection.PipeDNViewUnits.Metric_Thread, ModelConnection.TypeOfThread.Male)
     Public Property Port6 As ModelConnection
         Get
             Return Me._BottomWaterOutlet

@@ -140,7 +140,7 @@ Namespace Tools
                 ' Only split heat pumps whose Port1 faces down get the connection settings dialog.
                 If hp.ModelTable.HeatPumpType = HeatPumpTypes.Split Then
                     Dim cPoint = hp.Model.Port1
-                    If cPoint.Side = ModelConnection.Sides.Down Then
+                    If cPoint.Side = ModelConnection.Sides.Bottom Then
                         Dim result = SelectConnectionSettings(topmostElement)
                         If result = DialogResult.OK Then
                             Return True

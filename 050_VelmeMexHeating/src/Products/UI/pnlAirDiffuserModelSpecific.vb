@@ -98,14 +98,14 @@ Partial Public Class pnlAirDiffuserModelSpecific
                 Dim lTi As Infragistics.Win.ValueList
                 lTi = layout.ValueLists.Add("DNSides")
                 ' Each side is stored as its enum value, with its name as display text.
-                For Each item As VelmeMex.Piping.Products.ModelConnection.Sides In Enumeration.GetAllEnumValues(VelmeMex.Piping.Products.ModelConnection.Sides.Allsides)
+                For Each item As VelmeMex.Piping.Products.ModelConnection.Sides In Enumeration.GetAllEnumValues(VelmeMex.Piping.Products.ModelConnection.Sides.None)
                     lTi.ValueListItems.Add(item, item.ToString)
                 Next
             End If
             If Not layout.ValueLists.Exists("AlumSpiralODList") Then
                 Dim lTi As Infragistics.Win.ValueList
                 lTi = layout.ValueLists.Add("AlumSpiralODList")
-                For Each item In Enumeration.GetAllEnumValues(VelmeMex.Piping.Products.ModelConnection.Alum_Spiral_OD.del80)
+                For Each item In Enumeration.GetAllEnumValues(VelmeMex.Piping.Products.ModelConnection.Alum_Spiral_OD.Diam80)
                     lTi.ValueListItems.Add(VelmeMex.Piping.Products.ModelConnection.GetPipeAlum_Spiral(item))
                 Next
             End If
@@ -719,7 +719,7 @@ Partial Public Class pnlAirDiffuserModelSpecific
 
             Dim lastConnection As VelmeMex.Piping.Products.ModelConnection = _currentModel.Connections.LastItem
 
-            Dim side As VelmeMex.Piping.Products.ModelConnection.Sides = VelmeMex.Piping.Products.ModelConnection.Sides.y_
+            Dim side As VelmeMex.Piping.Products.ModelConnection.Sides = VelmeMex.Piping.Products.ModelConnection.Sides.None
             Dim x As Double = 0, y As Double = 0, z As Double = 50
             Dim dn As Integer = 100
 

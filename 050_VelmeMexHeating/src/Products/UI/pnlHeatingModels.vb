@@ -297,32 +297,32 @@ Public Class pnlHeatingModels
 
             If Not layout.ValueLists.Exists("AmericanThreadSizes") Then
                 vl = layout.ValueLists.Add("AmericanThreadSizes")
-                For Each size In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.ANSI_NPT))
+                For Each size As ModelConnection.ANSI_NPT In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.ANSI_NPT))
                     vl.ValueListItems.Add(ModelConnection.GetPipeANSI_NPT_DN(size))
                 Next
             End If
 
             If Not layout.ValueLists.Exists("DNUnits") Then
                 vl = layout.ValueLists.Add("DNUnits")
-                For Each unit As ModelConnection.PipeDNViewUnits In Enumeration.GetAllEnumValues(ModelConnection.PipeDNViewUnits.DN)
+                For Each unit As ModelConnection.PipeDNViewUnits In Enumeration.GetAllEnumValues(ModelConnection.PipeDNViewUnits.Flange)
                     vl.ValueListItems.Add(unit, unit.ToString)
                 Next
             End If
             If Not layout.ValueLists.Exists("CopperODList") Then
                 vl = layout.ValueLists.Add("CopperODList")
-                For Each size In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.Cu_OD))
+                For Each size As ModelConnection.Cu_OD In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.Cu_OD))
                     vl.ValueListItems.Add(ModelConnection.GetPipeCu_DN(size))
                 Next
             End If
             If Not layout.ValueLists.Exists("PlasticODList") Then
                 vl = layout.ValueLists.Add("PlasticODList")
-                For Each size In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.PP_R_OD))
+                For Each size As ModelConnection.PP_R_OD In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.PP_R_OD))
                     vl.ValueListItems.Add(ModelConnection.GetPipePP_R_DN(size))
                 Next
             End If
             If Not layout.ValueLists.Exists("FlexiblePlasticODList") Then
                 vl = layout.ValueLists.Add("FlexiblePlasticODList")
-                For Each size In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.PEX_OD))
+                For Each size As ModelConnection.PEX_OD In Enumeration.GetAllEnumValues(CType(Nothing, ModelConnection.PEX_OD))
                     vl.ValueListItems.Add(ModelConnection.GetPipePEX_DN(size))
                 Next
             End If
@@ -444,7 +444,7 @@ Public Class pnlHeatingModels
         If e.Cell.Column.Key = "FlueGasOutlet_DNInnerViewValue" Then
             Dim ExtProp As String = "FlueGasOutlet"
             Dim Connection As ModelConnection = CType(Reflection.PropertiesUtil.GetPropertyValue(ExtProp, Model, False), ModelConnection)
-            If Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.InchDecimalFraction Then
+            If Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_228 Then
 
                 e.Cell.Style = ColumnStyle.DropDownList
                 e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("BritishDNSizes")
@@ -460,23 +460,23 @@ Public Class pnlHeatingModels
                     If e.Cell.Column.Key = String.Format("{0}.DNViewValue", prop) Then
                         Dim Connection As ModelConnection = CType(Reflection.PropertiesUtil.GetPropertyValue(prop, Model, False), ModelConnection)
                         e.Cell.Style = ColumnStyle.DropDownList
-                        If Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.InchDecimalFraction Then
+                        If Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_228 Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("BritishDNSizes")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.ANSI_NPT Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.American_Thread Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("AmericanThreadSizes")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.DN Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.Flange Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("DNSizesList")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.Copper Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.Cu_Steel_OD Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("CopperODList")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.PP_R Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.PP_R_OD Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("PlasticODList")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.FlexiblePlastic Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.PEX Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("FlexiblePlasticODList")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.Metric Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.Metric_Thread Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("MetricThreadSizes")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.PVC_U Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.PP_PVC_U Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("PVC_UList")
-                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.AlumSpiral Then
+                        ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.Alum_Spiral Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("AlumSpiralODList")
                         ElseIf Connection.DNViewUnits = ModelConnection.PipeDNViewUnits.FreonPipe Then
                             e.Cell.ValueList = GridModels.DisplayLayout.ValueLists.Item("FreonPipeODList")

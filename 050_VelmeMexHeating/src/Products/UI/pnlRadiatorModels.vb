@@ -386,14 +386,14 @@ Public Class pnlRadiatorModels
         End If
         If Not layout.ValueLists.Exists("DNSides") Then
             Dim DNSides = layout.ValueLists.Add("DNSides")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.Sides.Both)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.Sides.None)
             For Each de As ModelConnection.Sides In allAgencies
                 DNSides.ValueListItems.Add(de, de.ToString)
             Next
         End If
         If Not layout.ValueLists.Exists("ThreadTypes") Then
             Dim ThreadTypeList = layout.ValueLists.Add("ThreadTypes")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.TypeOfThread.Metric)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.TypeOfThread.None)
             For Each de As ModelConnection.TypeOfThread In allAgencies
                 ThreadTypeList.ValueListItems.Add(de, de.ToString)
             Next
@@ -403,49 +403,49 @@ Public Class pnlRadiatorModels
         ' as text.
         If Not layout.ValueLists.Exists("BritishDNSizes") Then
             Dim DNSizes = layout.ValueLists.Add("BritishDNSizes")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.ISO_228.R_3_4)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.ISO_228.Three_to_4)
             For Each de As ModelConnection.ISO_228 In allAgencies
                 DNSizes.ValueListItems.Add(ModelConnection.GetPipeISO_228_DN(de))
             Next
         End If
         If Not layout.ValueLists.Exists("AmericanThreadSizes") Then
             Dim DNSizes = layout.ValueLists.Add("AmericanThreadSizes")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.ANSI_NPT.NPT_1_4)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.ANSI_NPT.one_to_4)
             For Each de In allAgencies
                 DNSizes.ValueListItems.Add(ModelConnection.GetPipeANSI_NPT_DN(de))
             Next
         End If
         If Not layout.ValueLists.Exists("DNUnits") Then
             Dim DNSizes = layout.ValueLists.Add("DNUnits")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PipeDNViewUnits.Native)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PipeDNViewUnits.Flange)
             For Each de As ModelConnection.PipeDNViewUnits In allAgencies
                 DNSizes.ValueListItems.Add(de, de.ToString)
             Next
         End If
         If Not layout.ValueLists.Exists("CopperODList") Then
             Dim CopperSizes = layout.ValueLists.Add("CopperODList")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.Cu_OD.Cu_6)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.Cu_OD.Diam6)
             For Each de In allAgencies
                 CopperSizes.ValueListItems.Add(ModelConnection.GetPipeCu_DN(de))
             Next
         End If
         If Not layout.ValueLists.Exists("PlasticODList") Then
             Dim PlasticSizes = layout.ValueLists.Add("PlasticODList")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PP_R_OD.PP_R_6)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PP_R_OD.none)
             For Each de In allAgencies
                 PlasticSizes.ValueListItems.Add(ModelConnection.GetPipePP_R_DN(de))
             Next
         End If
         If Not layout.ValueLists.Exists("FlexiblePlasticODList") Then
             Dim FlexiblePlasticSizes = layout.ValueLists.Add("FlexiblePlasticODList")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PEX_OD.PEX_12)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PEX_OD.Diam12)
             For Each de In allAgencies
                 FlexiblePlasticSizes.ValueListItems.Add(ModelConnection.GetPipePEX_DN(de))
             Next
         End If
         If Not layout.ValueLists.Exists("MetricThreadSizes") Then
             Dim metricsizes = layout.ValueLists.Add("MetricThreadSizes")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.MetricThreads.M20_1_5)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.MetricThreads.none)
             For Each de In allAgencies
                 metricsizes.ValueListItems.Add(ModelConnection.MetricThreadSizesToString(de))
             Next
@@ -459,7 +459,7 @@ Public Class pnlRadiatorModels
         End If
         If Not layout.ValueLists.Exists("PVC_UList") Then
             Dim PvcuSizes = layout.ValueLists.Add("PVC_UList")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PVC_U_OD.PVC_U_63)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(ModelConnection.PVC_U_OD.Diam63)
             For Each de In allAgencies
                 PvcuSizes.ValueListItems.Add(ModelConnection.GetPipePVC_U_DN(de))
             Next
@@ -556,7 +556,7 @@ Public Class pnlRadiatorModels
             Dim mc As ModelConnection = PropertiesUtil.GetPropertyValue(pn, ActiveModel)
             ' Style and list are set per cell on each activation, because the DN unit can differ
             ' from row to row.
-            If mc.DNViewUnits = ModelConnection.PipeDNViewUnits.BritishIntegers Then
+            If mc.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_228 Then
                 e.Cell.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList
                 e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("BritishDNSizes")
             Else
@@ -572,21 +572,21 @@ Public Class pnlRadiatorModels
                 If e.Cell.Column.Key = p & ".DNViewValue" Then
                     Dim mc As ModelConnection = PropertiesUtil.GetPropertyValue(p, ActiveModel)
                     e.Cell.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DropDownList
-                    If mc.DNViewUnits = ModelConnection.PipeDNViewUnits.BritishIntegers Then
+                    If mc.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_228 Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("BritishDNSizes")
-                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.ANSI Then
+                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.American_Thread Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("AmericanThreadSizes")
-                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.Native Then
+                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.Flange Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("DNSizesList")
-                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.Cu Then
+                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.Cu_Steel_OD Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("CopperODList")
-                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.PP_R Then
+                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.PP_R_OD Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("PlasticODList")
                     ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.PEX Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("FlexiblePlasticODList")
-                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.Metric Then
+                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.Metric_Thread Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("MetricThreadSizes")
-                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.PVC_U Then
+                    ElseIf mc.DNViewUnits = ModelConnection.PipeDNViewUnits.PP_PVC_U Then
                         e.Cell.ValueList = GridModels.DisplayLayout.ValueLists("PVC_UList")
                     End If
                     ' Only the first connection property whose column key matches is handled.

@@ -117,7 +117,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             If lAddPPCFuseCurve And PPCFuseIn > 0 Then
                 Dim CG As Electrical.Libraries.CharacteristicsGroup = Electrical.Libraries.Characteristics.SharedLib.GetGroup(New Guid("f91cfb3a-7aea-4b74-836c-9f1fcb80ba26"))
                 Dim CD As Electrical.Libraries.CharacteristicDevice = CG.GetDevice(PPCFuseIn)
-                Dim Curve As CharacteristicCurve = New CharacteristicCurve(CD, Me, Electrical.Libraries.CharacteristicDevice.CurvesTypes.Tripping, 0.3, Black, LineTypes.DashDotLine, 0, 50)
+                Dim Curve As CharacteristicCurve = New CharacteristicCurve(CD, Me, Electrical.Libraries.CharacteristicDevice.CurvesTypes.Tripping, 0.3, Black, LineTypes.DASHDOT, 0, 50)
                 Curve.ShowAdditionalTag = True
                 _Elements.Add(Curve)
             End If
@@ -158,7 +158,7 @@ Namespace Global.VelmeMex.Drawings.Charts
                 ' The title is centred one TitleHeight above the top of the document's bounding
                 ' box, including any translation just applied.
                 Dim CenterPoint As New Geometry.Point(_Document.GetBoundingBox.MidPoint.x, _Document.GetBoundingBox.Top + Me.TitleHeight)
-                Dim t As vdText = _Document.CreateText(True, Me.Title, CenterPoint.TogPoint, Me.TitleHeight, 0, PenColors.ByEnt, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHCenter, VectorDraw.Professional.Constants.VdConstVerJust.vdTextVTop)
+                Dim t As vdText = _Document.CreateText(True, Me.Title, CenterPoint.TogPoint, Me.TitleHeight, 0, PenColors.ByLayer, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHCenter, VectorDraw.Professional.Constants.VdConstVerJust.vdTextVTop)
                 FiguresGroup.AddFigure(t)
             End If
 
