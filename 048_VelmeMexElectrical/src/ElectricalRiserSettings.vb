@@ -96,13 +96,13 @@ Public Class ElectricalRiserSettings
             _AddPageBorder.Value = value
         End Set
     End Property
-    Public Property PageSize As PaperSize
+    Public Property PageSize As Global.VelmeMex.Drawings.Constants.PaperSize
         Get
             ' CType does not check that the stored integer is a defined PaperSize member. Any
             ' other integer comes back as an undefined enum value rather than failing.
-            Return CType(_PageSize.Value, PaperSize)
+            Return CType(_PageSize.Value, Global.VelmeMex.Drawings.Constants.PaperSize)
         End Get
-        Set(value As PaperSize)
+        Set(value As Global.VelmeMex.Drawings.Constants.PaperSize)
             ' The enum is stored by its underlying integer, so renumbering PaperSize members
             ' changes what stored values mean.
             _PageSize.Value = CInt(value)

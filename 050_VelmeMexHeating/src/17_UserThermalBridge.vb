@@ -121,7 +121,7 @@ Imports VelmeMex.Serialization
         End Set
     End Property
 
-    Private _Length As New TDoubleU(0, [Units].UnitTypeEnum.Length, "", "N2")
+    Private _Length As New TDoubleU(0, [Units].Categories.Length, "", "N2")
 
     Public Property Length() As Double
         Get
@@ -152,7 +152,7 @@ Imports VelmeMex.Serialization
         End Set
     End Property
 
-    Private _Psi As New TDoubleU(0, [Units].UnitTypeEnum.SpecificHeatSurfaces, "", "N3")
+    Private _Psi As New TDoubleU(0, [Units].Categories.LinearThermalTransmittance, "", "N3")
     Public Property Psi As Double
         Get
             Return _Psi.Value

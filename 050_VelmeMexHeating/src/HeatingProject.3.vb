@@ -182,7 +182,7 @@ Partial Public Class HeatingProject
                 Case TypeOf element Is VelmeMex.Piping.Elements.PipeFitting
                     Dim fitting As VelmeMex.Piping.Elements.PipeFitting = DirectCast(element, VelmeMex.Piping.Elements.PipeFitting)
                     If fitting.PipeFluid = VelmeMex.Piping.Elements.PipeRunningFluid.Supply Then
-                        If fitting.Type = VelmeMex.Piping.Elements.PipeFitting.FittingType.Junction Then
+                        If fitting.Type = VelmeMex.Piping.Elements.PipeFitting.FittingType.Branch Then
                             connected.Add(element, GetParent(element))
                         ElseIf fitting.Type = VelmeMex.Piping.Elements.PipeFitting.FittingType.Coupling Then
                             ' A supply coupling counts as fed only when its first connected

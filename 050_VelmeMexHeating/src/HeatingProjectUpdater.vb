@@ -728,7 +728,7 @@ Public Class HeatingProjectUpdater
 
         ' Add in the HeatingProject a new Piping Systems sub-item, requested for Pipes 
         'that this element's geometry is not plain (firstly the UnderFloorCircuit).
-        Dim addPS As PipingSystem = New PipingSystem(PipingSystem.Types.AluminiumFlex)
+        Dim addPS As PipingSystem = New PipingSystem(PipingSystem.Types.FlexiblePipe_ALUPEX)
 
         ' This system is added on every run of this step. Repeats are prevented only by the
         ' SchemaVersion check.

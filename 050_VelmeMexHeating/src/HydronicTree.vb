@@ -180,7 +180,7 @@ Public Class HydronicTree
 			Case TypeOf e Is DHWBoiler : Return "DHW"
 			Case TypeOf e Is FanCoilUnit : Return "FCU"
 			Case TypeOf e Is Manifold
-				If DirectCast(e, Manifold).ModelTable.ManifoldType = Piping.Products.TypeOfManifold.Main Then Return "MainManifold" Else Return "Manifold"
+				If DirectCast(e, Manifold).ModelTable.ManifoldType = Piping.Products.TypeOfManifold.BoilerRoomManifold Then Return "MainManifold" Else Return "Manifold"
 			Case TypeOf e Is PipeFitting
 				If DirectCast(e, PipeFitting).IsStopEnd Then Return "PipeStopEnd" Else Return "PipeT"
 			Case TypeOf e Is Heating.Elements.ConnectionPipe : Return ""
@@ -404,7 +404,7 @@ Public Class HydronicTree
 				Call n.Payload.SubNodeConnectionPoints.Add(nodeEL, valvePoint)
 				Dim manifoldEl As Manifold = DirectCast(n.Payload.Element, Manifold)
 				' Valve turn settings are labelled only on non-main manifolds.
-				If manifoldEl.ModelTable.ManifoldType <> Piping.Products.TypeOfManifold.Main Then
+				If manifoldEl.ModelTable.ManifoldType <> Piping.Products.TypeOfManifold.BoilerRoomManifold Then
 					Dim t As VectorDraw.Professional.vdFigures.vdText = _Doc.CreateText(True, nodeEL.Payload.ParentRoute.Valve_TurnsText, valvePoint.PolarUp(Settings.ManifoldValveTextHeight).TogPoint, Settings.ManifoldValveTextHeight, 0.0, PenColors.ByBLock, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerSuperiore, LayerZero, 0.0)
 					' Overrides the ByBlock pen so valve settings stand out in dark green.
 					t.PenColor.SystemColor = Color.DarkGreen

@@ -182,6 +182,21 @@ Public Class PipingSystem
 
         FlexibleAirDuct = 911
 
+        ''' <summary>A rigid HVAC air duct system (the default rigid system of a heating project).</summary>
+        HVACDuct = 912
+
+        ''' <summary>
+        ''' Systems named by the service they carry rather than by pipe material: heating and
+        ''' cooling flow and return, domestic hot and cold water, drainage.
+        ''' </summary>
+        HeatingSupply = 1000
+        HeatingReturn = 1001
+        CoolingSupply = 1002
+        CoolingReturn = 1003
+        DomesticHotWater = 1004
+        DomesticColdWater = 1005
+        Drainage = 1006
+
     End Enum
 
     Public Property SystemType() As Types

@@ -40,7 +40,7 @@ Namespace Reports
 		Sub New(Document As Document, Project As ElectricalProject, Pinakes As ExtendedList(Of Pinakas))
 			' The margins are set to zero so that each drawing's PDF page can use the whole A4
 			' sheet.
-			MyBase.new("", PageOrientations.Auto, PaperSizes.A4, -1)
+			MyBase.new("", PageOrientations.Portrait, PaperSizes.A4, -1)
 
 			' The string table is picked by report type name and current language, so renaming the
 			' class changes which file is loaded.
@@ -107,7 +107,7 @@ Namespace Reports
 					                                                 VectorDraw.Professional.vdObjects.vdFileProperties.PDFExportPropertiesFlags.ExportSolidFill
 					DC.Document.SaveAs(PDF)
 					' ShrinkToFit keeps a drawing larger than the sheet inside the page.
-					Dim PDFP = New PDFPage(PDF, 1, 0, 100) With {.SizeMode = PDFPage.SizeModes.ShrinkToFit}
+					Dim PDFP = New PDFPage(PDF, 1, 0, 100) With {.SizeMode = PDFPage.SizeModes.FitInSize}
 
 					If Panel.Dimensions.PrintSettings.Landscape Then PDFP.Rotation = 90
 

@@ -24,7 +24,7 @@ Namespace Reports
         Private _sketcher As Electrical.Sketches.Singleline
 
         Public Sub New(ByVal Document As Document, ByVal drDoc As Drawings.Document, project As ElectricalProject)
-            MyBase.New("SinglelineSymoblsLegend", PageOrientations.Portrait, PaperSizes.A4_210x297mm, -1.0F)
+            MyBase.New("SinglelineSymoblsLegend", PageOrientations.Portrait, PaperSizes.A4, -1.0F)
             ' With language "en" this loads "Electrical\rptSinglelineSymbolsLegend_en".
             _Strings = New LocalizedStrings(String.Format("Electrical\rpt{0}_{1}", TypeName(Me), Applications.Application.Current.Language))
 

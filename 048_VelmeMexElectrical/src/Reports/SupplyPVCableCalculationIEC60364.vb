@@ -33,7 +33,7 @@ Namespace Reports
         Public Event FillStatusChanged(status As String, max As Integer, position As Integer) Implements Documents.IDeferredProduction.FillStatusChanged
 
         Public Sub New(ByVal Document As VelmeMex.Documents.Document, project As ElectricalProject, listPinakes As TSystem.ComponentModel.ExtendedList(Of Elements.Pinakas))
-            MyBase.New("", VelmeMex.Documents.Section.PageOrientations.Portrait, VelmeMex.Documents.Section.PaperSizes.TA4, -1)
+            MyBase.New("", VelmeMex.Documents.Section.PageOrientations.Portrait, VelmeMex.Documents.Section.PaperSizes.A4, -1)
 
             ' The resource name includes the application language at construction time, so a later
             ' language change is not picked up by this instance.

@@ -282,7 +282,7 @@ Public Class BlockDiagramWithRecursion
 #Region "ADD_FORM"
         Dim ps As PaperSize = _BDS.PageSize
         Select Case ps
-            Case PaperSize.Custom
+            Case Global.VelmeMex.Drawings.Constants.PaperSize.Custom
                 FormW = _BDS.PageWidth
                 FormH = _BDS.PageHeight
 

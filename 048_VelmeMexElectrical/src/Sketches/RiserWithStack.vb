@@ -556,7 +556,7 @@ Namespace Sketches
             Document.vdDoc.ActiveTextStyle = vdtextstyle
 
 
-            Dim ps As Constants.PaperSize = _ERS.PageSize
+            Dim ps As Global.VelmeMex.Drawings.Constants.PaperSize = _ERS.PageSize
 
             Select Case ps
                 ' A user-defined size gets an outer frame at the page size plus an inner border

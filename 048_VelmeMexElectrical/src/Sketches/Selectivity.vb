@@ -83,7 +83,7 @@ Public Class Selectivity
 
     Private Sub AddFormA3_Landscape(Pinakas As Pinakas, Project As ElectricalProject)
         Dim FormPath = Application.Current.Folders.StartupPath("drawingforms", "A3_landscape_electrical.dwg")
-        Dim block As VectorDraw.Professional.vdPrimaries.vdBlock = doc.LoadBlock(FormPath)
+        Dim block As VectorDraw.Professional.vdPrimaries.vdBlock = doc.LoadBlock(FormPath, "")
 
         If block IsNot Nothing Then
             Dim Attributes As Dictionary(Of String, String) = GetFormAttributes(Pinakas, Project)

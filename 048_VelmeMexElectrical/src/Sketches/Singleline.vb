@@ -79,21 +79,21 @@ Public Class Singleline
         _Doc = Document
         ES = Settings
         FormatMode = Mode
-        _CapacitorBlock = _Doc.LoadBlock(BlockFullPath("CAP_D.dwg"))
-        _TerminaBlock = _Doc.LoadBlock(BlockFullPath("_TERMINA.DWG"))
-        _CableEndBoxBlock = _Doc.LoadBlock(BlockFullPath("ENDBOX_I.DWG"))
-        _CommentBlock = _Doc.LoadBlock(BlockFullPath("_COMMENT.DWG"))
-        _CableSimpleBlock = _Doc.LoadBlock(BlockFullPath("_CABLE.DWG"))
-        _CableBlockWithTrafo = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_TRAFO.DWG"))
-        _CableBlockWithGenerator = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_GENERATOR.DWG"))
-        _CableBlockWithUPS = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_UPS.DWG"))
-        _CableBlockWithSwitchBoard = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_SWITCHBOARD.DWG"))
-        _CableBlockWithMotor = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_MOTOR.DWG"))
-        _CableBlockWithLight = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_LIGHT.DWG"))
-        _CableBlockWithSocket = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_SOCKET.DWG"))
-        _CableWithoutCircleBlock = _Doc.LoadBlock(BlockFullPath("_CABLE_without_circle.DWG"))
-        _kwhBlock = _Doc.LoadBlock(BlockFullPath("kwh_meter_general.DWG"))
-        _MissingMaterialBlock = _Doc.LoadBlock(BlockFullPath("Missing_LibMaterial.dwg"))
+        _CapacitorBlock = _Doc.LoadBlock(BlockFullPath("CAP_D.dwg"), "")
+        _TerminaBlock = _Doc.LoadBlock(BlockFullPath("_TERMINA.DWG"), "")
+        _CableEndBoxBlock = _Doc.LoadBlock(BlockFullPath("ENDBOX_I.DWG"), "")
+        _CommentBlock = _Doc.LoadBlock(BlockFullPath("_COMMENT.DWG"), "")
+        _CableSimpleBlock = _Doc.LoadBlock(BlockFullPath("_CABLE.DWG"), "")
+        _CableBlockWithTrafo = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_TRAFO.DWG"), "")
+        _CableBlockWithGenerator = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_GENERATOR.DWG"), "")
+        _CableBlockWithUPS = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_UPS.DWG"), "")
+        _CableBlockWithSwitchBoard = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_SWITCHBOARD.DWG"), "")
+        _CableBlockWithMotor = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_MOTOR.DWG"), "")
+        _CableBlockWithLight = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_LIGHT.DWG"), "")
+        _CableBlockWithSocket = _Doc.LoadBlock(BlockFullPath("_CABLE_WITH_SOCKET.DWG"), "")
+        _CableWithoutCircleBlock = _Doc.LoadBlock(BlockFullPath("_CABLE_without_circle.DWG"), "")
+        _kwhBlock = _Doc.LoadBlock(BlockFullPath("kwh_meter_general.DWG"), "")
+        _MissingMaterialBlock = _Doc.LoadBlock(BlockFullPath("Missing_LibMaterial.dwg"), "")
     End Sub
     Public ReadOnly Property Document As Document
         Get
@@ -878,7 +878,7 @@ Public Class Singleline
     Private Function GetMaterialSketch(ByVal m As Libraries.Material, ByVal pt As gPoint, ByVal p0 As gPoint, ByVal IsPartOfIncomer As Boolean, ByVal TogetherWithSPD As Boolean, ByVal TogetherWithCT As Boolean) As SingleLineSketch
         ' A material whose block file does not load is drawn with the missing-material block. Only
         ' if that block also failed to load is the sketch returned empty.
-        Dim blockName As vdBlock = _Doc.LoadBlock(BlockFullPath(m.SingleLineBlock_IEC))
+        Dim blockName As vdBlock = _Doc.LoadBlock(BlockFullPath(m.SingleLineBlock_IEC), "")
         If blockName Is Nothing Then
             blockName = _MissingMaterialBlock
         End If
@@ -938,7 +938,7 @@ Public Class Singleline
         If ShowMCCBSetings AndAlso m.ApplicationField = ApplicationsField.OverCurrentProtection AndAlso
             (m.ProtectiveDevice = ProtectiveDeviceTypes.MCCB Or m.ProtectiveDevice = ProtectiveDeviceTypes.ACB) Then
             Dim hh As MCCBSettings = m.Settings
-            Dim TripB As vdBlock = _Doc.LoadBlock(BlockFullPath(hh.SinglelineSettingsBlock))
+            Dim TripB As vdBlock = _Doc.LoadBlock(BlockFullPath(hh.SinglelineSettingsBlock), "")
 
             Dim Att As Dictionary(Of String, String) = New Dictionary(Of String, String)
             Att.Add("I1", String.Format("I1={0:N0}A", hh.I1))
@@ -962,7 +962,7 @@ Public Class Singleline
         ' Materials without accessories use their own block. MCBs and MCCBs/ACBs with accessories
         ' are composed from mechanism and accessory blocks around InsPoint.
         If mat.Accessories.Count = 0 Then 'no accessories
-            mBlock = _Doc.LoadBlock(mat.BlockFullPath)
+            mBlock = _Doc.LoadBlock(mat.BlockFullPath, "")
             If mBlock Is Nothing Then
                 mBlock = _MissingMaterialBlock
             End If
@@ -1031,7 +1031,7 @@ Public Class Singleline
 
         Dim Mi2 As VectorDraw.Professional.vdFigures.vdInsert
         If NoMotorOp = False Then
-            mBlock = _Doc.LoadBlock(mat.BlockFullPath)
+            mBlock = _Doc.LoadBlock(mat.BlockFullPath, "")
             If mBlock Is Nothing Then
                 mBlock = _MissingMaterialBlock
             End If
@@ -1160,7 +1160,7 @@ Public Class Singleline
                 sketch.AddFigure(Mi4)
             End If
         Else
-            mBlock = _Doc.LoadBlock(mat.BlockFullPath)
+            mBlock = _Doc.LoadBlock(mat.BlockFullPath, "")
             If mBlock Is Nothing Then
                 mBlock = _MissingMaterialBlock
             End If
@@ -1371,9 +1371,9 @@ Public Class Singleline
             ' The form block is loaded once per instance and reused for every page; application Id
             ' 20 uses a different form file.
             If Application.Current.Id = 20 Then
-                _FormBlock = _Doc.LoadBlock(Application.Current.Folders.StartupPath("drawingforms", "a3_landscape_inst.dwg"))
+                _FormBlock = _Doc.LoadBlock(Application.Current.Folders.StartupPath("drawingforms", "a3_landscape_inst.dwg"), "")
             Else
-                _FormBlock = _Doc.LoadBlock(Application.Current.Folders.StartupPath("drawingforms", "A3_landscape_electrical.dwg"))
+                _FormBlock = _Doc.LoadBlock(Application.Current.Folders.StartupPath("drawingforms", "A3_landscape_electrical.dwg"), "")
             End If
 
         End If
@@ -1424,7 +1424,7 @@ Public Class Singleline
     End Sub
     Private Sub InsertLegendForm(ByVal Title As String, ByVal PageNo As Integer, ByVal TotalPages As Integer, ByVal p As ElectricalProject)
         If _FormBlock Is Nothing Then
-            _FormBlock = _Doc.LoadBlock(Application.Current.Folders.StartupPath("drawingforms", "A3_landscape_electrical.dwg"))
+            _FormBlock = _Doc.LoadBlock(Application.Current.Folders.StartupPath("drawingforms", "A3_landscape_electrical.dwg"), "")
         End If
 
         ' Project data for the legend sheets comes from the first sub-board of the PPC node. The
@@ -1501,7 +1501,7 @@ Public Class Singleline
         Dim result As New List(Of Cell)
 
         'first cell
-        Dim blockName As vdBlock = _Doc.LoadBlock(BlockFullPath(m.LibMaterial.SingleLineBlock_IEC))
+        Dim blockName As vdBlock = _Doc.LoadBlock(BlockFullPath(m.LibMaterial.SingleLineBlock_IEC), "")
         If blockName Is Nothing Then
             blockName = _MissingMaterialBlock
         End If

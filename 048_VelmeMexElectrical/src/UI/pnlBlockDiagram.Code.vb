@@ -38,12 +38,12 @@ Partial Public Class pnlBlockDiagram
 
     Private Sub FillComboBoxes()
         ComboFormSize.Items.Clear()
-        ComboFormSize.Items.Add(New XComboItem("A4 297 x 210", PaperSize.A4))
-        ComboFormSize.Items.Add(New XComboItem("A3 420 x 297", PaperSize.A3))
-        ComboFormSize.Items.Add(New XComboItem("A2 594 x 420", PaperSize.A2))
-        ComboFormSize.Items.Add(New XComboItem("A1 840 x 594", PaperSize.A1))
-        ComboFormSize.Items.Add(New XComboItem("A0 1188 x 840", PaperSize.A0))
-        ComboFormSize.Items.Add(New XComboItem(Me("Custom"), PaperSize.Custom))
+        ComboFormSize.Items.Add(New XComboItem("A4 297 x 210", Global.VelmeMex.Drawings.Constants.PaperSize.A4))
+        ComboFormSize.Items.Add(New XComboItem("A3 420 x 297", Global.VelmeMex.Drawings.Constants.PaperSize.A3))
+        ComboFormSize.Items.Add(New XComboItem("A2 594 x 420", Global.VelmeMex.Drawings.Constants.PaperSize.A2))
+        ComboFormSize.Items.Add(New XComboItem("A1 840 x 594", Global.VelmeMex.Drawings.Constants.PaperSize.A1))
+        ComboFormSize.Items.Add(New XComboItem("A0 1188 x 840", Global.VelmeMex.Drawings.Constants.PaperSize.A0))
+        ComboFormSize.Items.Add(New XComboItem(Me("Custom"), Global.VelmeMex.Drawings.Constants.PaperSize.Custom))
     End Sub
 
     Private Sub SetIcons()
@@ -167,7 +167,7 @@ Partial Public Class pnlBlockDiagram
 
     ''' <summary>The width and height fields are shown only for a custom page size.</summary>
     Public Sub UpdateUnboundControls()
-        GroupCustomSize.Visible = ActiveProject.ElectricalSettings.BlockDiagramSettings.PageSize = PaperSize.Custom
+        GroupCustomSize.Visible = ActiveProject.ElectricalSettings.BlockDiagramSettings.PageSize = Global.VelmeMex.Drawings.Constants.PaperSize.Custom
         GroupInverterDiagram.Visible = TypeOf ActiveNode Is Inverter OrElse TypeOf ActiveNode Is MPPT
     End Sub
 

@@ -95,12 +95,12 @@ Public Class pnlRiser
 
   Private Sub FillComboBoxes()
 
-    ComboFormSize.Items.Add(New XComboItem("A4 297 x 210", PaperSize.A4))
-    ComboFormSize.Items.Add(New XComboItem("A3 420 x 297", PaperSize.A3))
-    ComboFormSize.Items.Add(New XComboItem("A2 594 x 420", PaperSize.A2))
-    ComboFormSize.Items.Add(New XComboItem("A1 840 x 594", PaperSize.A1))
-    ComboFormSize.Items.Add(New XComboItem("A0 1188 x 840", PaperSize.A0))
-    ComboFormSize.Items.Add(New XComboItem(Me("Custom"), PaperSize.Custom))
+    ComboFormSize.Items.Add(New XComboItem("A4 297 x 210", Global.VelmeMex.Drawings.Constants.PaperSize.A4))
+    ComboFormSize.Items.Add(New XComboItem("A3 420 x 297", Global.VelmeMex.Drawings.Constants.PaperSize.A3))
+    ComboFormSize.Items.Add(New XComboItem("A2 594 x 420", Global.VelmeMex.Drawings.Constants.PaperSize.A2))
+    ComboFormSize.Items.Add(New XComboItem("A1 840 x 594", Global.VelmeMex.Drawings.Constants.PaperSize.A1))
+    ComboFormSize.Items.Add(New XComboItem("A0 1188 x 840", Global.VelmeMex.Drawings.Constants.PaperSize.A0))
+    ComboFormSize.Items.Add(New XComboItem(Me("Custom"), Global.VelmeMex.Drawings.Constants.PaperSize.Custom))
 
   End Sub
 
@@ -218,7 +218,7 @@ Public Class pnlRiser
 
   Public Sub UpdateUnboundControls()
     ' The width and height fields are shown only when the page size is Custom.
-    GroupCustomSize.Visible = ActiveProject.ElectricalRiserSettings.PageSize = PaperSize.Custom
+    GroupCustomSize.Visible = ActiveProject.ElectricalRiserSettings.PageSize = Global.VelmeMex.Drawings.Constants.PaperSize.Custom
   End Sub
 
   Public ReadOnly Property ToolSet As Toolset Implements IHasToolSet.ToolSet

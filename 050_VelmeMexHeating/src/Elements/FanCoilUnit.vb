@@ -460,7 +460,7 @@ Public Class FanCoilUnit
 
     Public Overrides ReadOnly Property PD_without_valves As Double
         Get
-            Return Units.UnitConverter.Convert(Dpwc_H, Units.Units.WaterPressureDrop.kPa, Project.Units.Unit_WaterPressureDrop)
+            Return Units.UnitConverter.Convert(Dpwc_H, VelmeMex.Units.WaterPressureDrop.kPa, Project.Units.Unit_WaterPressureDrop)
         End Get
     End Property
 

@@ -427,7 +427,7 @@ Namespace Elements
         ''' </summary>
         Protected ReadOnly Property G_lit_h As Double
             Get
-                Return Units.UnitConverter.Convert(G, Project.Units.Unit_CircuitWaterFlowRate, Units.Units.CircuitWaterFlowRate.liters_per_hour)
+                Return Units.UnitConverter.Convert(G, Project.Units.Unit_CircuitWaterFlowRate, VelmeMex.Units.CircuitWaterFlowRate.liters_per_hour)
             End Get
         End Property
 
@@ -469,7 +469,7 @@ Namespace Elements
         ''' </summary>
         Public ReadOnly Property Sum_Dp_TA As Double
             Get
-                Return Units.UnitConverter.Convert(_Sum_Dp_TA, Units.Units.WaterPressureDrop.kPa, Project.Units.Unit_WaterPressureDrop)
+                Return Units.UnitConverter.Convert(_Sum_Dp_TA, VelmeMex.Units.WaterPressureDrop.kPa, Project.Units.Unit_WaterPressureDrop)
             End Get
         End Property
 

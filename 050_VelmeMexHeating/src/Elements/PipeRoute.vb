@@ -332,7 +332,7 @@ Namespace Elements
                                 Dim LFitting = TryCast(ToElement, Piping.Elements.PipeFitting)
                                 ' Only an isolated stop end forces zero flow. Other fittings leave
                                 ' G unchanged.
-                                If LFitting.Type = Piping.Elements.PipeFitting.FittingType.IsolatedStopEnd Then
+                                If LFitting.Type = Piping.Elements.PipeFitting.FittingType.StopEnd Then
                                     _G.Value = 0
                                 End If
                             End If

@@ -349,7 +349,7 @@ Public Class FloorHeatingCover
     ''' Unit-aware value of kind uThermalResistance with default 0, bounded by the NO_MIN_VALUE and
     ''' NO_MAX_VALUE constants.
     ''' </summary>
-    Private _Rb As VelmeMex.DataTypes.TDoubleU = New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.cUnits.uUnits.uThermalResistance, "Rλb", "N3", VelmeMex.DataTypes.TDoubleU.NO_MIN_VALUE, VelmeMex.DataTypes.TDoubleU.NO_MAX_VALUE, 1)
+    Private _Rb As VelmeMex.DataTypes.TDoubleU = New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.Categories.ThermalResistance, "Rλb", "N3", VelmeMex.DataTypes.TDoubleU.NO_MIN_VALUE, VelmeMex.DataTypes.TDoubleU.NO_MAX_VALUE, 1)
 
     ''' <summary>
     ''' Field initializers run in declaration order before the constructor body, so when Me is

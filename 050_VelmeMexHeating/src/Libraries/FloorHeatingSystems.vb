@@ -24,11 +24,11 @@ Namespace Libraries
 
 #Region " Properties "
 		Private _Units As New ObjectReference()
-		Public Property Units() As Units.Units Implements ILibraryWithUnits.Units
+		Public Property Units() As VelmeMex.Units Implements ILibraryWithUnits.Units
 			Get
 				Return _Units.Obj
 			End Get
-			Set(ByVal value As Units.Units)
+			Set(ByVal value As VelmeMex.Units)
 				_Units.Obj = value
 			End Set
 		End Property
@@ -109,7 +109,7 @@ Namespace Libraries
 
 		Public Sub New()
 		End Sub
-		Public Sub New(ByVal type As LibraryType, ByVal units As Units.Units)
+		Public Sub New(ByVal type As LibraryType, ByVal units As VelmeMex.Units)
 			MyBase.New(type)
 
 			Dim cFile As String = "floorheating_systems.lib"

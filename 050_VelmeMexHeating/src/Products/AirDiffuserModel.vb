@@ -55,8 +55,8 @@ Namespace Products
             _No_of_Slots = New DataTypes.TInteger(1, , , , , , "AirDiffusers_No_of_Slots")
             ' Both lengths display with one decimal because of "N1", so a stored 12.0 shows as
             ' 12.0 in the current length unit.
-            _BladesPitch = New DataTypes.TDoubleU(12.0, EUnits.LengthUnitType, "S", "N1")
-            _BorderWidth = New DataTypes.TDoubleU(32.0, EUnits.LengthUnitType, "Fr", "N1")
+            _BladesPitch = New DataTypes.TDoubleU(12.0, VelmeMex.Units.Categories.Dimensions, "S", "N1")
+            _BorderWidth = New DataTypes.TDoubleU(32.0, VelmeMex.Units.Categories.Dimensions, "Fr", "N1")
             _PlenumColor = New TColor(Color.Gray, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")
             _BladeColor = New TColor(Color.BlueViolet, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")
             _FrameColor = New TColor(System.Drawing.Color.Blue, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")

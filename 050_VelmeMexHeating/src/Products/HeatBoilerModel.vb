@@ -69,10 +69,10 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
     ''' The water ports sit on opposite sides, inlet east and outlet west. Their pipe sizes use the
     ''' system unit, while the flue port's DN is in millimetres.
     ''' </summary>
-    Private _WaterInlet As New ModelConnection(Side:=ModelConnection.Sides.Right, D1:=300, D2:=400, D3:=50, DN:=10, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.ISO_228, TypeOfThread:=ModelConnection.TypeOfThread.Male)
-    Private _WaterOutlet As New ModelConnection(Side:=ModelConnection.Sides.Left, D1:=300, D2:=400, D3:=50, DN:=10, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.ISO_228, TypeOfThread:=ModelConnection.TypeOfThread.Male)
-    Private _FlueGasOutlet As New ModelConnection(Side:=ModelConnection.Sides.Right, D1:=500, D2:=800, D3:=34, DN:=160, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.Millimeters, TypeOfThread:=ModelConnection.TypeOfThread.None)
-    Private _DrainInOut As New ModelConnection(Side:=ModelConnection.Sides.Right, D1:=150, D2:=250, D3:=34, DN:=5, PipeDNViewUnits:=ModelConnection.PipeDNViewUnits.ISO_228, TypeOfThread:=ModelConnection.TypeOfThread.Male)
+    Private _WaterInlet As New ModelConnection(Side:=ModelConnection.Sides.Right, x:=300, y:=400, z:=50, DNEnumaration:=10, dnUnits:=ModelConnection.PipeDNViewUnits.ISO_228, threadtype:=ModelConnection.TypeOfThread.Male)
+    Private _WaterOutlet As New ModelConnection(Side:=ModelConnection.Sides.Left, x:=300, y:=400, z:=50, DNEnumaration:=10, dnUnits:=ModelConnection.PipeDNViewUnits.ISO_228, threadtype:=ModelConnection.TypeOfThread.Male)
+    Private _FlueGasOutlet As New ModelConnection(Side:=ModelConnection.Sides.Right, x:=500, y:=800, z:=34, DNEnumaration:=160, dnUnits:=ModelConnection.PipeDNViewUnits.Millimeters, threadtype:=ModelConnection.TypeOfThread.None)
+    Private _DrainInOut As New ModelConnection(Side:=ModelConnection.Sides.Right, x:=150, y:=250, z:=34, DNEnumaration:=5, dnUnits:=ModelConnection.PipeDNViewUnits.ISO_228, threadtype:=ModelConnection.TypeOfThread.Male)
 
 #End Region
 

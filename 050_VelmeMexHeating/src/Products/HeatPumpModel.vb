@@ -741,7 +741,7 @@ Public Class HeatPumpModel
         Dim pCenter As Point = Point.Zero
         Dim ControlBaseFace As New Polyline
         Dim poliIndoorUnit As Polyline = GetFilletedPolylineIndoorUnit(pCenter, ControlBaseFace)
-        Dim kapStyle As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.None
+        Dim kapStyle As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.No
         ' Shaded mode caps only the top, wireframe caps the top and the floor, and every other
         ' mode draws no caps.
         Select Case RenderMode

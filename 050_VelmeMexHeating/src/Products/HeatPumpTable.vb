@@ -240,7 +240,7 @@ Namespace Products
       End Get
     End Property
 
-    Public Overrides Function GetModelPanel(key As String, units As Units.Units, language As String) As VelmeMex.Products.UI.IModelSpecificPanel
+    Public Overrides Function GetModelPanel(key As String, units As VelmeMex.Units, language As String) As VelmeMex.Products.UI.IModelSpecificPanel
       Select Case key
         Case GetType(VelmeMex.Heating.Products.UI.pnlHeatPumpModelSpecific).Name
           Return New VelmeMex.Heating.Products.UI.pnlHeatPumpModelSpecific(units)

@@ -823,17 +823,17 @@ Public Class RadiatorModel
         ' With CurveResolution 0, only the extruded body is drawn. Brackets and section faces are
         ' skipped here, and port sketches are skipped by the caller.
         If CurveResolution = 0 Then
-            figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, plc, _Height, pColor, CommonSketches.KapakiaStyles.SimpleFlat))
+            figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, plc, _Height, pColor, CommonSketches.KapakiaStyles.Faces))
             Return figureList
         End If
         '2)GET KAPAKIA STYLE
-        Dim kstyle As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.SimpleFlat
+        Dim kstyle As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.Faces
 
         ' Wireframe gets simple flat caps, Exploded gets multicolour, and every other mode gets
         ' detailed flat.
         Select Case RenderMode
             Case ViewTypes3D.Wireframe
-                kstyle = CommonSketches.KapakiaStyles.SimpleFlat
+                kstyle = CommonSketches.KapakiaStyles.Faces
             Case ViewTypes3D.Exploded
                 kstyle = CommonSketches.KapakiaStyles.MultiColor
             Case Else
@@ -857,9 +857,9 @@ Public Class RadiatorModel
         ' Only the copy is drawn; pleftAtt itself stays at base height.
         Dim pright As Polyline = pleftAtt.Copy()
         pright.AddZ(0.07)
-        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pright, 0.04, Color.Gray, CommonSketches.KapakiaStyles.SimpleFlat, Nothing))
+        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pright, 0.04, Color.Gray, CommonSketches.KapakiaStyles.Faces, Nothing))
         pright.AddZ(_Height - 0.07 - 0.07 - 0.04)
-        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pright, 0.04, Color.Gray, CommonSketches.KapakiaStyles.SimpleFlat, Nothing))
+        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pright, 0.04, Color.Gray, CommonSketches.KapakiaStyles.Faces, Nothing))
 
         '===
         'RIGHTATT
@@ -869,9 +869,9 @@ Public Class RadiatorModel
         Dim patt4T2 As Point = patt1T2.Polar(Math.PI / 2, 0.01)
         Dim pRightAtt As New Polyline(False, patt1T2, patt4T2, patt3T2, patt2T2)
         pRightAtt.AddZ(0.07)
-        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pRightAtt, 0.04, Color.Gray, CommonSketches.KapakiaStyles.SimpleFlat, Nothing))
+        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pRightAtt, 0.04, Color.Gray, CommonSketches.KapakiaStyles.Faces, Nothing))
         pRightAtt.AddZ(_Height - 0.07 - 0.07 - 0.04)
-        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pRightAtt, 0.04, Color.Gray, CommonSketches.KapakiaStyles.SimpleFlat, Nothing))
+        figureList.AddRange(CommonSketches.GetExtruded3DPolyline(doc, pRightAtt, 0.04, Color.Gray, CommonSketches.KapakiaStyles.Faces, Nothing))
 
         Select Case Me.RadiatorTable.RadiatorType
             Case RadiatorTable.RadiatorTypes.Panel_Compact_Profil, RadiatorTable.RadiatorTypes.Vertical_Panel_Profil, RadiatorTable.RadiatorTypes.Panel_Compact_Ventil_Profil

@@ -22,10 +22,10 @@ Namespace Products
             Dim CBF2 As New Polyline
             Dim pl70 As Polyline = GetFilletedPolylineOutDoorUnit(Point.Zero, H1, W1, D1, 0, CBF1, CBF2)
             ' E3DModelControl and any other mode keep Cube.
-            Dim KapakiaStyle As VelmeMex.Drawings.CommonSketches.KapakiaStyles = KapakiaStyles.Cube
+            Dim KapakiaStyle As VelmeMex.Drawings.CommonSketches.KapakiaStyles = KapakiaStyles.Faces
             Select Case RenderMode
                 Case ViewTypes3D.E3DModel
-                    KapakiaStyle = KapakiaStyles.NoCube
+                    KapakiaStyle = KapakiaStyles.No
                 Case ViewTypes3D.E3DWireFrame
                     KapakiaStyle = KapakiaStyles.CubeNoTop
             End Select
@@ -74,10 +74,10 @@ Namespace Products
             ' GetFilletedPolylineOutDoorUnit (p9F5, p9F6), the front edge at -D1/2.
             Dim QuadeP04 As Point = pl70.Vertexes.Item(4)
             Dim QuadeP05 As Point = pl70.Vertexes.Item(5)
-            Dim KapakiaStyle As VelmeMex.Drawings.CommonSketches.KapakiaStyles = KapakiaStyles.Cube
+            Dim KapakiaStyle As VelmeMex.Drawings.CommonSketches.KapakiaStyles = KapakiaStyles.Faces
             Select Case RenderMode
                 Case ViewTypes3D.E3DModel
-                    KapakiaStyle = KapakiaStyles.NoCube
+                    KapakiaStyle = KapakiaStyles.No
                 Case ViewTypes3D.E3DWireFrame
                     KapakiaStyle = KapakiaStyles.CubeNoTop
             End Select

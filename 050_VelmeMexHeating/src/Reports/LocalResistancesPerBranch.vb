@@ -122,11 +122,11 @@ Namespace Reports
             ' The flow is converted to m³/h to match the KVs unit in the column header. The drop
             ' comes back in kPa and is then converted to the project's pressure-drop unit for
             ' display.
-            Dim G405 As Double = Units.UnitConverter.Convert(pr.G, _project.Units.Unit_WaterFlowRate, Units.Units.WaterFlowRate.m3h)
+            Dim G405 As Double = Units.UnitConverter.Convert(pr.G, _project.Units.Unit_WaterFlowRate, VelmeMex.Units.WaterFlowRate.m3h)
             For Each accessory As PipeAccessory In pr.BranchKVAccessories
                 Counter += 1
                 Dim DPkpa As Double = ValveKVs.FindValve_PD_kPa(accessory.Model.ValveKVs.KVs, G405)
-                Dim PDmm As Double = Units.UnitConverter.Convert(DPkpa, Units.Units.WaterPressureDrop.kPa, _project.Units.Unit_WaterPressureDrop)
+                Dim PDmm As Double = Units.UnitConverter.Convert(DPkpa, VelmeMex.Units.WaterPressureDrop.kPa, _project.Units.Unit_WaterPressureDrop)
                 Dim i As Integer = pr.BranchKVAccessories.IndexOf(accessory) + 1
                 Table.AddCell($"{i}")
                 Table.AddCell(accessory.Table.Name, , , VelmeMex.Documents.Style.HorizontalAlignments.Left)

@@ -192,7 +192,7 @@ Namespace Sketches
                     ' Only a primary manifold moves the connection to its next secondary outlet
                     ' for the leading route. Any other manifold keeps its primary supply and
                     ' return points.
-                    If rmSk1.Manifold.ModelTable.ManifoldType = VelmeMex.Piping.Products.TypeOfManifold.Primary Then
+                    If rmSk1.Manifold.ModelTable.ManifoldType = VelmeMex.Piping.Products.TypeOfManifold.BoilerRoomManifold Then
                         p1 = rmSk1.GetNextSecondarySupplyPoint(leadingPR)
                         p2 = rmSk1.GetNextSecondaryReturnPoint(leadingPR)
                     End If
@@ -271,7 +271,7 @@ Namespace Sketches
                     End If
                 ElseIf TypeOf skChild Is Piping.Sketches.RiserManifoldSketch AndAlso TypeOf skFather Is Piping.Sketches.RiserColumnSketch Then
                     Dim rmSk1 As Piping.Sketches.RiserManifoldSketch = skChild
-                    If rmSk1.Manifold.ModelTable.ManifoldType = VelmeMex.Piping.Products.TypeOfManifold.Primary Then
+                    If rmSk1.Manifold.ModelTable.ManifoldType = VelmeMex.Piping.Products.TypeOfManifold.BoilerRoomManifold Then
                         P1 = skFather.PrimarySupplyPoint
                         P11 = rmSk1.GetNextSecondarySupplyPoint(leadingPR)
                         P2 = skFather.PrimaryReturnPoint
@@ -562,8 +562,8 @@ Namespace Sketches
                 If p.FromElement Is Nothing Then Continue For
                 ' Routes that start or end at a plugged fitting are left out of the main list. A
                 ' route with no ToElement counts as not ending at one.
-                Dim isFromAFitting = TypeOf p.FromElement Is Piping.Elements.PipeFitting AndAlso DirectCast(p.FromElement, Piping.Elements.PipeFitting).Type = Piping.Elements.PipeFitting.FittingType.Plugged
-                Dim isToAFitting = TypeOf p.ToElement Is Piping.Elements.PipeFitting AndAlso DirectCast(p.ToElement, Piping.Elements.PipeFitting).Type = Piping.Elements.PipeFitting.FittingType.Plugged
+                Dim isFromAFitting = TypeOf p.FromElement Is Piping.Elements.PipeFitting AndAlso DirectCast(p.FromElement, Piping.Elements.PipeFitting).Type = Piping.Elements.PipeFitting.FittingType.StopEnd
+                Dim isToAFitting = TypeOf p.ToElement Is Piping.Elements.PipeFitting AndAlso DirectCast(p.ToElement, Piping.Elements.PipeFitting).Type = Piping.Elements.PipeFitting.FittingType.StopEnd
                 If Not isFromAFitting AndAlso Not isToAFitting Then
                     Select Case p.RouteType
                         ' Loop and underfloor routes get their own tables, so they are excluded

@@ -1523,7 +1523,7 @@ Namespace Tools
 		''' </summary>
 		Private Function TestWallSnap(currentPoint As VelmeMex.Architectural.Elements.aPoint, wallOffset As Double) As Boolean
 			
-			Dim offset As Double = Units.UnitConverter.Convert(0.3, LengthMeasurementUnits.Meter, MyBuilding.LengthUnit)
+			Dim offset As Double = Units.UnitConverter.Convert(0.3, VelmeMex.Units.Length.meter, MyBuilding.LengthUnit)
 			
 			For Each w As VelmeMex.Architectural.Elements.Wall In _Walls
 				Dim p As VelmeMex.Geometry.Point = currentPoint.GetProjection(w.MiddleLine, False)
@@ -1561,8 +1561,8 @@ Namespace Tools
 		''' </summary>
 		Private Function TestWallContact(CurrentPoint As VelmeMex.Architectural.Elements.aPoint) As Boolean
 			
-			Dim offset As Double = Units.UnitConverter.Convert(0.3, LengthMeasurementUnits.Meter, MyBuilding.LengthUnit)
-			Dim EvaluationStepLength As Double = Units.UnitConverter.Convert(0.05, LengthMeasurementUnits.Meter, MyBuilding.LengthUnit)
+			Dim offset As Double = Units.UnitConverter.Convert(0.3, VelmeMex.Units.Length.meter, MyBuilding.LengthUnit)
+			Dim EvaluationStepLength As Double = Units.UnitConverter.Convert(0.05, VelmeMex.Units.Length.meter, MyBuilding.LengthUnit)
 			
 			For Each w As VelmeMex.Architectural.Elements.Wall In _Walls
 				Dim WallMidPoint As Point = CurrentPoint.GetProjection(w.MiddleLine, False)
@@ -1641,9 +1641,9 @@ Namespace Tools
 					End If
 					
 				Else								'FCU
-					Dim offset As Double = Units.UnitConverter.Convert(0.3, LengthMeasurementUnits.Meter,
+					Dim offset As Double = Units.UnitConverter.Convert(0.3, VelmeMex.Units.Length.meter,
 					                                           ActiveProject.Building.LengthUnit)
-					Dim EvaluationStepLength As Double = Units.UnitConverter.Convert(0.05, LengthMeasurementUnits.Meter,
+					Dim EvaluationStepLength As Double = Units.UnitConverter.Convert(0.05, VelmeMex.Units.Length.meter,
 					                                           ActiveProject.Building.LengthUnit)
 					Dim NumberOfSteps As Integer = CInt((offset / EvaluationStepLength))
 					Dim availableContactPoints As New List(Of Point)

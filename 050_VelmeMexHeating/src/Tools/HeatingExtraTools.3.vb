@@ -120,14 +120,14 @@ Namespace Tools
 					"manifoldtool",
 					Function()
 						Return _
-						    New ManifoldTool(_VDControl.BaseControl, _project, StatusLabel, ManifoldTool.Type.Manifold, GetFlatManager)
+						    New ManifoldTool(_VDControl.BaseControl, _project, StatusLabel, ManifoldTool.Type.ApartmentManifold, GetFlatManager)
 					End Function
 				},
 				{
 					"mainmanifoldtool",
 					Function()
 						Return _
-						    New ManifoldTool(_VDControl.BaseControl, _project, StatusLabel, ManifoldTool.Type.MainManifold,
+						    New ManifoldTool(_VDControl.BaseControl, _project, StatusLabel, ManifoldTool.Type.BoilerRoomManifold,
 						                     GetFlatManager)
 					End Function
 				},
@@ -135,7 +135,7 @@ Namespace Tools
 					"custommanifoldtool",
 					Function()
 						Return _
-						    New ManifoldTool(_VDControl.BaseControl, _project, StatusLabel, ManifoldTool.Type.CustomManifold,
+						    New ManifoldTool(_VDControl.BaseControl, _project, StatusLabel, ManifoldTool.Type.CustomMadeManifold,
 						                     GetFlatManager)
 					End Function
 				},
@@ -498,7 +498,7 @@ Namespace Tools
 				Case TypeOf element Is HeatGenerator ' Heat Pump, Wall hung Boiler, Condensing Boiler
 					Topic = $"{Topic}generator/properties"
 				Case TypeOf element Is VelmeMex.Piping.Elements.Manifold
-					If DirectCast(element, VelmeMex.Piping.Elements.Manifold).ModelTable.ManifoldType = VelmeMex.Piping.Products.TypeOfManifold.BollerRoom Then
+					If DirectCast(element, VelmeMex.Piping.Elements.Manifold).ModelTable.ManifoldType = VelmeMex.Piping.Products.TypeOfManifold.BoilerRoomManifold Then
 						Topic += "manifold/properties"
 					Else
 						Topic += "boilerroom-manifold"

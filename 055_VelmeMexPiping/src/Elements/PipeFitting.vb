@@ -69,6 +69,8 @@ Namespace Elements
             Elbow = 0
             Branch
             StopEnd
+            ''' <summary>A straight joint between two pipes in line.</summary>
+            Coupling
         End Enum
 
         Public Enum Size

@@ -593,6 +593,8 @@ Public Class ModelConnection
         Female = 2
         ''' <summary>A plain rounded end with no thread.</summary>
         Rounded = 3
+        ''' <summary>A cylindrical (parallel) pipe thread, as on the flare ports of split units.</summary>
+        CylindricalPipeThread = 4
     End Enum
     Public Enum ThreadStandard
         None = 0
@@ -1762,6 +1764,10 @@ Public Class ModelConnection
         ''' <summary>The sides by number (their values): side 1 is the front, side 6 the top.</summary>
         Side1 = Front
         Side6 = Top
+        ''' <summary>No side assigned yet (a new port before the user places it).</summary>
+        None = 0
+        ''' <summary>A port not bound to one face: the unit takes its pipes from any side.</summary>
+        All = 31
     End Enum
 End Class
 

@@ -53,7 +53,7 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
 
 
     'IHasToolSet
-    Public ReadOnly Property Units As Units.Unit.Units
+    Public ReadOnly Property Units As VelmeMex.Units
         Get
             Return project.Units
         End Get

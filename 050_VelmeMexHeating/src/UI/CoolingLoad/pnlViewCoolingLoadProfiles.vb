@@ -44,7 +44,7 @@ Public Class pnlViewCoolingLoadProfiles
     ''' </summary>
     Private loadType As CoolingLoadType = CoolingLoadType.SpaceLoad
     Private UnitW As String
-    Private _Units As Units.Units
+    Private _Units As VelmeMex.Units
     Public ReadOnly Property ToolSet As Toolset Implements IHasToolSet.ToolSet
         Get
             Return _Toolset
