@@ -23,16 +23,16 @@ Public Class BlockDiagramSettings
     ''' PaperSize. The two enums are linked only through the stored integer, so their numeric
     ''' values must stay aligned.
     ''' </summary>
-    Private _PageSize As New VelmeMex.DataTypes.TInteger(enum_NormalSize.A_2002_420x594, "", "", , , 1, "", "", True, VelmeMex.DataTypes.SchemaInfo.CatName.Cat_PaperSize)                          'PageSize
-    Private _AddPageBorder As New VelmeMex.DataTypes.TBoolean(False, True, "", "", VelmeMex.DataTypes.SchemaInfo.CatName.Cat_PaperSize, enumPropType:=VelmeMex.DataTypes.SchemaInfo.PropType.YesOrNo)          'AddPageBorder
+    Private _PageSize As New VelmeMex.DataTypes.TInteger(enum_NormalSize.A_2002_420x594, "", "", , , 1, "", "", True, "Cat_PaperSize")                          'PageSize
+    Private _AddPageBorder As New VelmeMex.DataTypes.TBoolean(False, True, "", "", "Cat_PaperSize", PropertyType:=VelmeMex.DataTypes.SchemaInfo.PropType.YesOrNo)          'AddPageBorder
     ''' <summary>
     ''' PageWidth and PageHeight are built with Cat_CustomPaperSize, while the paper-size choice
     ''' and the border flag use Cat_PaperSize.
     ''' </summary>
-    Private _PageWidth As New VelmeMex.DataTypes.TDouble(1000, "", "", 0, , 10, "", "", True, VelmeMex.DataTypes.SchemaInfo.CatName.Cat_CustomPaperSize)            'PageWidth
-    Private _PageHeight As New VelmeMex.DataTypes.TDouble(500, "", "", 0, , 10, "", "", True, VelmeMex.DataTypes.SchemaInfo.CatName.Cat_CustomPaperSize)          'PageHeight
-    Private _Title As New VelmeMex.DataTypes.TString("ΚΥΒΟ-ΔΙΑΓΡΑΜΜΑ ΗΛ.ΕΓΚΑΤΑΣΤΑΣΗΣ", True, "", "", VelmeMex.DataTypes.SchemaInfo.CatName.Cat_Legend)                'Title
-    Private _DrawingNo As New VelmeMex.DataTypes.TString("Α-2001", True, "", "", VelmeMex.DataTypes.SchemaInfo.CatName.Cat_Legend)                            'DrawingNo
+    Private _PageWidth As New VelmeMex.DataTypes.TDouble(1000, "", "", 0, , 10, "", "", True, "Cat_CustomPaperSize")            'PageWidth
+    Private _PageHeight As New VelmeMex.DataTypes.TDouble(500, "", "", 0, , 10, "", "", True, "Cat_CustomPaperSize")          'PageHeight
+    Private _Title As New VelmeMex.DataTypes.TString("ΚΥΒΟ-ΔΙΑΓΡΑΜΜΑ ΗΛ.ΕΓΚΑΤΑΣΤΑΣΗΣ", True, "", "", "Cat_Legend")                'Title
+    Private _DrawingNo As New VelmeMex.DataTypes.TString("Α-2001", True, "", "", "Cat_Legend")                            'DrawingNo
     Private _BoxWidth As New VelmeMex.DataTypes.TDouble(70, "", "N1", 0, , 1)                    'BoxWidth
     Private _BoxHeight As New VelmeMex.DataTypes.TDouble(35, "", "N1", 0, , 1)                     'BoxHeight
     Private _HorizontalMargin As New VelmeMex.DataTypes.TDouble(10, "", "N1", 0, , 1)             'HorizontalMargin

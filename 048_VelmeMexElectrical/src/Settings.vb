@@ -10,31 +10,31 @@ Imports VelmeMex.Applications
 ''' </summary>
 Public Class Settings
     Implements ISerializable
-    Private _ModulePosition As TInteger = New TInteger(defaultValue:=Elements.PVArray_Symbol.PVModulePosition.Vertical, autoRange:=False, format:="", editFormat:="", minValue:=0)
+    Private _ModulePosition As TInteger = New TInteger(value:=Elements.PVArray_Symbol.PVModulePosition.Vertical, format:="", Min:=0)
     ''' <summary>
     ''' Row and module counts start at 1, so a layout never has zero rows or an empty row.
     ''' </summary>
-    Private _NoOfRows As TInteger = New TInteger(defaultValue:=1, autoRange:=False, format:="N2", editFormat:="N0", minValue:=1, maxValue:=Nothing, step:=1)
-    Private _NoOfModulesPerRow As TInteger = New TInteger(1, autoRange:=False, format:="N1", editFormat:="N0", minValue:=1, maxValue:=Nothing, step:=1)
-    Private _NoOfModulesPerPVString As TInteger = New TInteger(25, autoRange:=False, format:="N1", editFormat:="N0", minValue:=1, maxValue:=Nothing, step:=1)
-    Private _PVArrayCorridorWidth As TDoubleU = New TDoubleU(3, uType:=801, format:="N2", minValue:=1, maxValue:=Nothing, step:=0.1)
+    Private _NoOfRows As TInteger = New TInteger(value:=1, format:="N2", Min:=1, Increment:=1)
+    Private _NoOfModulesPerRow As TInteger = New TInteger(1, format:="N1", Min:=1, Increment:=1)
+    Private _NoOfModulesPerPVString As TInteger = New TInteger(25, format:="N1", Min:=1, Increment:=1)
+    Private _PVArrayCorridorWidth As TDoubleU = New TDoubleU(3, unit:=801, format:="N2", Min:=1, Increment:=0.1)
     ''' <summary>
     ''' How many times the array height is left free to avoid shading. It has no upper limit and
     ''' cannot go below 1.
     ''' </summary>
-    Private _PVArrayHeightMultiplierToAvoidShading As TDouble = New TDouble(3, offset:="k", format:="N2", minValue:=1, maxValue:=Nothing, step:=0.01)
+    Private _PVArrayHeightMultiplierToAvoidShading As TDouble = New TDouble(3, symbol:="k", format:="N2", Min:=1, Increment:=0.01)
     ''' <summary>
     ''' Gap between modules, from 0 to 1 in steps of 0.001.
     ''' </summary>
-    Private _PVModulesClearance As TDoubleU = New TDoubleU(0.01, uType:=801, format:="N3", minValue:=0, maxValue:=1.0, step:=0.001)
+    Private _PVModulesClearance As TDoubleU = New TDoubleU(0.01, unit:=801, format:="N3", Min:=0, Max:=1.0, Increment:=0.001)
     ''' <summary>
     ''' The default installation kind is PhotoVoltaicPark.
     ''' </summary>
-    Private _PhotoVoltaicInstallation As TInteger = New TInteger(defaultValue:=PhotoVoltaicInstallationKind.PhotoVoltaicPark, autoRange:=False, format:="", editFormat:="", minValue:=0)
-    Private _PVNetMeteringPackageGUID As TString = New TString(defaultValue:="")
-    Private _DefaultlibPVModuleModelGUID As TString = New TString(defaultValue:="4e21244d-15c4-4dd1-9a2d-97f3c2c32f3a")
-    Private _DefaultlibInverterModelGUID As TString = New TString(defaultValue:="d876cfc4-e476-4d4a-b27c-dff48b9080b0")
-    Private _DefaultlibSolarCableModelGUID As TString = New TString(defaultValue:="cb3a30b4-d5a1-4567-9341-43921c41eebe")
+    Private _PhotoVoltaicInstallation As TInteger = New TInteger(value:=PhotoVoltaicInstallationKind.PhotoVoltaicPark, format:="", Min:=0)
+    Private _PVNetMeteringPackageGUID As TString = New TString(value:="")
+    Private _DefaultlibPVModuleModelGUID As TString = New TString(value:="4e21244d-15c4-4dd1-9a2d-97f3c2c32f3a")
+    Private _DefaultlibInverterModelGUID As TString = New TString(value:="d876cfc4-e476-4d4a-b27c-dff48b9080b0")
+    Private _DefaultlibSolarCableModelGUID As TString = New TString(value:="cb3a30b4-d5a1-4567-9341-43921c41eebe")
     ''' <summary>
     ''' These model references hold the object itself through ObjectReference.Obj, unlike the
     ''' Defaultlib*GUID fields, which hold only a guid string.
@@ -48,8 +48,8 @@ Public Class Settings
     Private _DefaultProductTables As TDictionary(Of String, ObjectReference) = New TDictionary(Of String, ObjectReference)
 
 
-    Private _DefaultLibTransfomerDetailGUID As TString = New TString(defaultValue:="a23bc91c-195a-48c8-8f24-9d388842127a")
-    Private _DefaultLibLowVoltTransfomerDetailGUID As TString = New TString(defaultValue:="56776b75-6b8a-4ea8-9415-758a687fa157")
+    Private _DefaultLibTransfomerDetailGUID As TString = New TString(value:="a23bc91c-195a-48c8-8f24-9d388842127a")
+    Private _DefaultLibLowVoltTransfomerDetailGUID As TString = New TString(value:="56776b75-6b8a-4ea8-9415-758a687fa157")
 
     Private _MediumVoltageULL As TDoubleU = New TDoubleU(20, -1, "", "N2", 1, 100, 1, "", "Πολική Τάση Μέσης Τάσης")
     Private _GridMVAmax As TDoubleU = New TDoubleU(250, -1, "", "N0", 0, 10000, 10, "GRID_MVA", "Ισχύς δικτύου ΔΕΗ σε MVA")
@@ -59,7 +59,7 @@ Public Class Settings
 
     Private _TrafoKVA As TDoubleU = New TDoubleU(400, -1, "", "N0", 100, Decimal.MaxValue, 10, "TRAFO_KVA", "Oνομ.ισχύς Μ/Σ")
     Private _TrafoUT As TDoubleU = New TDoubleU(5, -1, "", "N1", 1, 100, 0.1, "TRAFO_UT", "Τάση βραχυκύκλωσης %")
-    Private _TrafoParallelOperation_Check As TBoolean = New TBoolean(defaultValue:=False)
+    Private _TrafoParallelOperation_Check As TBoolean = New TBoolean(value:=False)
     Private _LowVoltageULL As TDoubleU = New TDoubleU(400, 4001, "", "N0", 0, 1000, 1, "", "To Voltage των τριφασικών πινάκων")
     Private _LowVoltageULN As TDoubleU = New TDoubleU(230, 4001, "", "N0", 0, 1000, 1, "", "To Voltage των μονοφασικών πινάκων")
     Private _HZ As TDoubleU = New TDoubleU(50, -1, "", "N1", 0, 100, 1)
@@ -73,7 +73,7 @@ Public Class Settings
     Private _DUmaxTotal_light As TDoubleU = New TDoubleU(3, 5001, "", "N1", 0.1, 100, 1, "DUPC_max")
     Private _Minmm2Incomer As TDoubleU = New TDoubleU(4, -1, "", "N1", 1, Decimal.MaxValue, 0.5, "MIN_MM2_IN")
     Private _Minmm2Feeder As TDoubleU = New TDoubleU(1.5, -1, "", "N1", 1, Decimal.MaxValue, 0.5, "MIN_MM2_L")
-    Private _ReducedNeutralCheck As TBoolean = New TBoolean(defaultValue:=True)
+    Private _ReducedNeutralCheck As TBoolean = New TBoolean(value:=True)
     Private _ReducedNeutralConductorIndex As TInteger = New TInteger()
     Private _SupplyGUID As TString = New TString
     ''' <summary>
@@ -95,42 +95,42 @@ Public Class Settings
     ''' This field's name is written with Greek capital letters, not the Latin ones used in
     ''' Brand_ABB_Participates_Check, so a search for the Latin spelling does not find it.
     ''' </summary>
-    Private _Brand_ΑΒΒ_Participates_Check As TBoolean = New TBoolean(defaultValue:=True)
-    Private _Brand_CHINT_Participates_Check As TBoolean = New TBoolean(defaultValue:=True)
-    Private _Brand_EATON_Participates_Check As TBoolean = New TBoolean(defaultValue:=False)
-    Private _Brand_GEYER_Participates_Check As TBoolean = New TBoolean(defaultValue:=False)
-    Private _Brand_GEWISS_Participates_Check As TBoolean = New TBoolean(defaultValue:=False)
-    Private _Brand_HAGER_Participates_Check As TBoolean = New TBoolean(defaultValue:=True)
-    Private _Brand_LEGRAND_Participates_Check As TBoolean = New TBoolean(defaultValue:=True)
-    Private _Brand_SCHNEIDER_Participates_Check As TBoolean = New TBoolean(defaultValue:=True)
-    Private _Brand_SCHRACK_Participates_Check As TBoolean = New TBoolean(defaultValue:=False)
-    Private _Brand_SIEMENS_Participates_Check As TBoolean = New TBoolean(defaultValue:=True)
-    Private _Brand_Bravotix_Participates_Check As TBoolean = New TBoolean(defaultValue:=True)
+    Private _Brand_ΑΒΒ_Participates_Check As TBoolean = New TBoolean(value:=True)
+    Private _Brand_CHINT_Participates_Check As TBoolean = New TBoolean(value:=True)
+    Private _Brand_EATON_Participates_Check As TBoolean = New TBoolean(value:=False)
+    Private _Brand_GEYER_Participates_Check As TBoolean = New TBoolean(value:=False)
+    Private _Brand_GEWISS_Participates_Check As TBoolean = New TBoolean(value:=False)
+    Private _Brand_HAGER_Participates_Check As TBoolean = New TBoolean(value:=True)
+    Private _Brand_LEGRAND_Participates_Check As TBoolean = New TBoolean(value:=True)
+    Private _Brand_SCHNEIDER_Participates_Check As TBoolean = New TBoolean(value:=True)
+    Private _Brand_SCHRACK_Participates_Check As TBoolean = New TBoolean(value:=False)
+    Private _Brand_SIEMENS_Participates_Check As TBoolean = New TBoolean(value:=True)
+    Private _Brand_Bravotix_Participates_Check As TBoolean = New TBoolean(value:=True)
 
-    Private _Permitted13AMCBCheck As TBoolean = New TBoolean(defaultValue:=False)
-    Private _ShowMCBTrippingCurveLetterCheck As TBoolean = New TBoolean(defaultValue:=True)
-    Private _ShowMCBBreakingCapacity As TBoolean = New TBoolean(defaultValue:=False)
+    Private _Permitted13AMCBCheck As TBoolean = New TBoolean(value:=False)
+    Private _ShowMCBTrippingCurveLetterCheck As TBoolean = New TBoolean(value:=True)
+    Private _ShowMCBBreakingCapacity As TBoolean = New TBoolean(value:=False)
     Private _DefaultMCBProperties As TInteger = New TInteger()
 
-    Private _SocketsMCBMinInEquals16ACheck As TBoolean = New TBoolean(defaultValue:=True)
+    Private _SocketsMCBMinInEquals16ACheck As TBoolean = New TBoolean(value:=True)
     Private _MCB_Icn_min As TDoubleU = New TDoubleU(6, 4801, "", "N1", 3, 100, 1)
     Private _MCCB_Icu_min As TDoubleU = New TDoubleU(16, 4801, "", "N1", 3, 100, 1)
-    Private _MCB_NEUTRAL_POLE_Check As TBoolean = New TBoolean(defaultValue:=False)
-    Private _ShowMCCBSetingsCheck As TBoolean = New TBoolean(defaultValue:=True)
-    Private _ShowMCCBBreakingCapacity As TBoolean = New TBoolean(defaultValue:=False)
-    Private _MCCBDesignationLetter_Q As TBoolean = New TBoolean(defaultValue:=False)
-    Private _Permitted_25A_RCDCheck As TBoolean = New TBoolean(defaultValue:=True)
-    Private _NYY_instead_E1VVCheck As TBoolean = New TBoolean(defaultValue:=False)
-    Private _CableLengthVisible As TBoolean = New TBoolean(defaultValue:=True)
-    Private _CableDUVisible As TBoolean = New TBoolean(defaultValue:=False)
-    Private _IbVisible As TBoolean = New TBoolean(defaultValue:=False)
-    Private _IzVisible As TBoolean = New TBoolean(defaultValue:=False)
-    Private _IrVisible As TBoolean = New TBoolean(defaultValue:=False)
-    Private _LoadBlockVisible As TBoolean = New TBoolean(defaultValue:=False)
-    Private _LoadPowerVisible As TBoolean = New TBoolean(defaultValue:=True)
-    Private _LoadcosfVisible As TBoolean = New TBoolean(defaultValue:=False)
-    Private _LoadDUtotalVisible As TBoolean = New TBoolean(defaultValue:=False)
-    Private _AutoCreateConnectionCircuit As TBoolean = New TBoolean(defaultValue:=False)
+    Private _MCB_NEUTRAL_POLE_Check As TBoolean = New TBoolean(value:=False)
+    Private _ShowMCCBSetingsCheck As TBoolean = New TBoolean(value:=True)
+    Private _ShowMCCBBreakingCapacity As TBoolean = New TBoolean(value:=False)
+    Private _MCCBDesignationLetter_Q As TBoolean = New TBoolean(value:=False)
+    Private _Permitted_25A_RCDCheck As TBoolean = New TBoolean(value:=True)
+    Private _NYY_instead_E1VVCheck As TBoolean = New TBoolean(value:=False)
+    Private _CableLengthVisible As TBoolean = New TBoolean(value:=True)
+    Private _CableDUVisible As TBoolean = New TBoolean(value:=False)
+    Private _IbVisible As TBoolean = New TBoolean(value:=False)
+    Private _IzVisible As TBoolean = New TBoolean(value:=False)
+    Private _IrVisible As TBoolean = New TBoolean(value:=False)
+    Private _LoadBlockVisible As TBoolean = New TBoolean(value:=False)
+    Private _LoadPowerVisible As TBoolean = New TBoolean(value:=True)
+    Private _LoadcosfVisible As TBoolean = New TBoolean(value:=False)
+    Private _LoadDUtotalVisible As TBoolean = New TBoolean(value:=False)
+    Private _AutoCreateConnectionCircuit As TBoolean = New TBoolean(value:=False)
 
 
     Private _BusBarElementsPositionNorm As TDoubleU = New TDoubleU(10, -1, "", "", Decimal.MinValue, Decimal.MaxValue, 1)
@@ -140,7 +140,7 @@ Public Class Settings
     Private _SingleLineTextHeight As TDoubleU = New TDoubleU(2, -1, "", "", Decimal.MinValue, Decimal.MaxValue, 1)
     Private _SingleLineLoadNoTextHeight As TDoubleU = New TDoubleU(2, -1, "", "", Decimal.MinValue, Decimal.MaxValue, 1)
     Private _SingleLineForm As New TString
-    Private _SingleLineWithForm As TBoolean = New TBoolean(defaultValue:=True)
+    Private _SingleLineWithForm As TBoolean = New TBoolean(value:=True)
 
     Public ReadOnly Property TrafoReactance As Double
         Get

@@ -38,9 +38,9 @@ Namespace Elements
       Protected _libCableMotor As Object = Nothing
       Protected _libCableMotorGUID As New DataTypes.TString("", True)
 
-      Protected _PESeparateConductorCheck As New DataTypes.TBoolean(True, True, dropDownListSource:="YesNo")
-      Protected _PESeparateConductorManually As New DataTypes.TBoolean(False, True, dropDownListSource:="YesNo")
-      Protected _NSeparateConductorCheck As New DataTypes.TBoolean(True, True, dropDownListSource:="YesNo")
+      Protected _PESeparateConductorCheck As New DataTypes.TBoolean(True, True, Format:="YesNo")
+      Protected _PESeparateConductorManually As New DataTypes.TBoolean(False, True, Format:="YesNo")
+      Protected _NSeparateConductorCheck As New DataTypes.TBoolean(True, True, Format:="YesNo")
 
       Protected _IkUser As New DataTypes.TDoubleU(15000, 4101, "", "N0", 0, 500000, 1000, , , True)
       Protected _tUser As New DataTypes.TDouble(1, "", "N3", 0.01, 5, 0.05, , , True)
@@ -57,7 +57,7 @@ Namespace Elements
       Protected _NumberOfCableTrays As New DataTypes.TInteger(1, "", "N0", 1, 6, 1, "", "", True)
 
       Protected _ThirdHarmonicPercent As New DataTypes.TDouble(0, "", "N1", 0, 500, 5, "", "", True)
-      Protected _ThirdHarmonicCheck As New DataTypes.TBoolean(False, True, dropDownListSource:="YesNo")
+      Protected _ThirdHarmonicCheck As New DataTypes.TBoolean(False, True, Format:="YesNo")
 
       Public _SminSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "Smin", "N0", Decimal.MinValue, Decimal.MaxValue, Decimal.One)
 

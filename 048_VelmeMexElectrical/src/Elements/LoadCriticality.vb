@@ -24,22 +24,22 @@ Public Class LoadCriticality
     End Enum
 
     Private _GUID As Guid = Guid.NewGuid
-    Private ReadOnly _Criticality As New TInteger(ValueType:=SchemaInfo.PropType.Fix)
+    Private ReadOnly _Criticality As New TInteger(PropertyType:=SchemaInfo.PropType.Fix)
     Private ReadOnly _Name As New TString
     ''' <summary>
     ''' Allowed range is 0 to 1 in steps of 0.01. The default of 1 counts every installed kW as
     ''' absorbed.
     ''' </summary>
-    Private ReadOnly _Simultaneity As New TDouble(1, FieldID:="ks",
-                                                  def:="N2", min:=0, Max:=1, inc:=0.01)
+    Private ReadOnly _Simultaneity As New TDouble(1, symbol:="ks",
+                                                  Format:="N2", min:=0, Max:=1, Increment:=0.01)
     ''' <summary>
     ''' Allowed range is 0.1 to 1. The default of 1 makes kVA equal kW.
     ''' </summary>
-    Private ReadOnly _MeanCosF As New TDouble(1, def:="N2", min:=0.1, Max:=1, inc:=0.1)
-    Private ReadOnly _NoOfLoads As New TInteger(ValueType:=SchemaInfo.PropType.Fix)
-    Private ReadOnly _InstalledKW As New TDoubleU(0, 4301, FieldID:="Pins", def:="N2")
-    Private ReadOnly _AbsorbedKW As New TDoubleU(0, 4301, FieldID:="P", def:="N2")
-    Private ReadOnly _AbsorbedKVA As New TDoubleU(0, 5201, FieldID:="S", def:="N2")
+    Private ReadOnly _MeanCosF As New TDouble(1, Format:="N2", min:=0.1, Max:=1, Increment:=0.1)
+    Private ReadOnly _NoOfLoads As New TInteger(PropertyType:=SchemaInfo.PropType.Fix)
+    Private ReadOnly _InstalledKW As New TDoubleU(0, 4301, symbol:="Pins", Format:="N2")
+    Private ReadOnly _AbsorbedKW As New TDoubleU(0, 4301, symbol:="P", Format:="N2")
+    Private ReadOnly _AbsorbedKVA As New TDoubleU(0, 5201, symbol:="S", Format:="N2")
 
     Public Property guid() As Guid Implements ISerializable.guid
         Get
@@ -175,20 +175,20 @@ Public Class LoadKind
     End Enum
 
     Private _GUID As Guid = Guid.NewGuid
-    Private ReadOnly _SupplyCategory As New TInteger(ValueType:=SchemaInfo.PropType.Fix)
-    Private ReadOnly _SortNo As New TInteger(ValueType:=SchemaInfo.PropType.Fix)
+    Private ReadOnly _SupplyCategory As New TInteger(PropertyType:=SchemaInfo.PropType.Fix)
+    Private ReadOnly _SortNo As New TInteger(PropertyType:=SchemaInfo.PropType.Fix)
     Private ReadOnly _Name As New TString
-    Private ReadOnly _Simultaneity As New TDouble(1, FieldID:="g",
-                                                  def:="N2", min:=0, Max:=1, inc:=0.01)
-    Private ReadOnly _MeanCosF As New TDouble(1, def:="N2", min:=0.1, Max:=1, inc:=0.1)
-    Private ReadOnly _NoOfLoads As New TInteger(ValueType:=SchemaInfo.PropType.Fix)
+    Private ReadOnly _Simultaneity As New TDouble(1, symbol:="g",
+                                                  Format:="N2", min:=0, Max:=1, Increment:=0.01)
+    Private ReadOnly _MeanCosF As New TDouble(1, Format:="N2", min:=0.1, Max:=1, Increment:=0.1)
+    Private ReadOnly _NoOfLoads As New TInteger(PropertyType:=SchemaInfo.PropType.Fix)
     ''' <summary>
     ''' Unlike LoadCriticality, these power fields use one decimal and are flagged length-based.
     ''' </summary>
-    Private ReadOnly _InstalledKW As New TDoubleU(0, 4301, FieldID:="Pins", def:="N1", isLenghtBased:=True)
-    Private ReadOnly _AbsorbedKW As New TDoubleU(0, 4301, FieldID:="P", def:="N1", isLenghtBased:=True)
-    Private ReadOnly _AbsorbedKVA As New TDoubleU(0, 5201, FieldID:="S", def:="N1", isLenghtBased:=True)
-    Private ReadOnly _Locked As New TBoolean(False, ValueType:=SchemaInfo.PropType.YESNO)
+    Private ReadOnly _InstalledKW As New TDoubleU(0, 4301, symbol:="Pins", Format:="N1")
+    Private ReadOnly _AbsorbedKW As New TDoubleU(0, 4301, symbol:="P", Format:="N1")
+    Private ReadOnly _AbsorbedKVA As New TDoubleU(0, 5201, symbol:="S", Format:="N1")
+    Private ReadOnly _Locked As New TBoolean(False, PropertyType:=SchemaInfo.PropType.YESNO)
 
     Public Property guid() As Guid Implements ISerializable.guid
         Get

@@ -132,7 +132,7 @@ Public Class InspectionProtocol
     Private _MeasurementCheck_3_1yes As New TBoolean(True)
     Private _MeasurementCheck_3_1no As New TBoolean(False)
     Private _MeasurementCheck_3_1 As New TBoolean(True)
-    Private _EarthResistance As New TDouble(0R, decimals:="N2", minimum:=0, step:=0.1R)
+    Private _EarthResistance As New TDouble(0R, Format:="N2", Min:=0, Increment:=0.1R)
 
     ''' <summary>
     ''' The stored 0 maps to whichever EarthingSystemType member has the value 0. EarthTypeIndex

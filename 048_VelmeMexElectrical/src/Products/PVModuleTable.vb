@@ -308,7 +308,7 @@ Namespace Products
         ''' negative values are not rejected by these fields. The 1000 V default is what a new
         ''' module starts with.
         ''' </summary>
-        Private _MaxSystemVoltage As New TDoubleU(1000, DataTypes.SchemaInfo.UnitType.Voltage_V, "Umax", "N0", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Electrical_Data", SchemaInfo.PropType.Ordinary)
+        Private _MaxSystemVoltage As New TDoubleU(1000, UnitTypes.Voltage, "Umax", "N0", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Electrical_Data", SchemaInfo.PropType.Ordinary)
         ''' <summary>
         ''' Commercial free-text field. The default "+5/-0 %" is stored as text and never parsed
         ''' into numbers.
@@ -318,7 +318,7 @@ Namespace Products
         ''' <summary>
         ''' The default rated current is 15 A, shown with no decimals because of the N0 format.
         ''' </summary>
-        Private _MaxSeriesFuse As New TDoubleU(15, DataTypes.SchemaInfo.UnitType.Current_A, "In", "N0", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Electrical_Data", SchemaInfo.PropType.Ordinary)
+        Private _MaxSeriesFuse As New TDoubleU(15, UnitTypes.ElectricCurrentLowVoltage, "In", "N0", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Electrical_Data", SchemaInfo.PropType.Ordinary)
 
         Private _CellMaterial As New TInteger(PVModuleTable.CellMaterials.Mono_crystalline_Silicon, , , Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Basic_Data", SchemaInfo.PropType.Ordinary)
         Private _CellSize As New TInteger(PVModuleTable.CellSizes.Cell_156x156mm_6x6inch, , , Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Basic_Data", SchemaInfo.PropType.Ordinary)
@@ -329,10 +329,10 @@ Namespace Products
         ''' The dimension defaults are 1660 x 990 x 50, and the Dimensions property reports them as
         ''' mm.
         ''' </summary>
-        Private _Height As New TDoubleU(1660, DataTypes.SchemaInfo.UnitType.Length, "H", "N1", Decimal.MinValue, Decimal.MaxValue, 10, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
-        Private _Width As New TDoubleU(990, DataTypes.SchemaInfo.UnitType.Length, "W", "N1", Decimal.MinValue, Decimal.MaxValue, 10, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
-        Private _Depth As New TDoubleU(50, DataTypes.SchemaInfo.UnitType.Length, "D", "N1", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
-        Private _Weight As New TDoubleU(20, DataTypes.SchemaInfo.UnitType.Weight_kg, "G", "N1", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
+        Private _Height As New TDoubleU(1660, UnitTypes.Length, "H", "N1", Decimal.MinValue, Decimal.MaxValue, 10, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
+        Private _Width As New TDoubleU(990, UnitTypes.Length, "W", "N1", Decimal.MinValue, Decimal.MaxValue, 10, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
+        Private _Depth As New TDoubleU(50, UnitTypes.Length, "D", "N1", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
+        Private _Weight As New TDoubleU(20, UnitTypes.Weight, "G", "N1", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Dimensions", SchemaInfo.PropType.Ordinary)
 
         Private _FrontSheet As New TInteger(PVModuleTable.FrontSheets.Solar_glass_TSG, , , Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Construction", SchemaInfo.PropType.Ordinary)
         Private _BackSheet As New TInteger(PVModuleTable.BackSheets.Polymer_sheet, , , Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Construction", SchemaInfo.PropType.Ordinary)
@@ -345,7 +345,7 @@ Namespace Products
         ''' The NOCT default is 45 °C, and the NOCT label names the grid column group for this
         ''' temperature data.
         ''' </summary>
-        Private _NominalOperatingCellTemperature As New TDoubleU(45, DataTypes.SchemaInfo.UnitType.Temperature_C, "NOCT", "N1", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Temperature_Parameters", SchemaInfo.PropType.Ordinary)
+        Private _NominalOperatingCellTemperature As New TDoubleU(45, UnitTypes.Temperature, "NOCT", "N1", Decimal.MinValue, Decimal.MaxValue, 1, , , True, "Cat_Temperature_Parameters", SchemaInfo.PropType.Ordinary)
         ''' <summary>
         ''' N3 shows three decimals, so the defaults appear as 0.040, -0.310 and -0.440.
         ''' </summary>

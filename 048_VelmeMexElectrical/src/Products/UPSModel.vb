@@ -60,7 +60,7 @@ Namespace Products
         ''' Power starts at 0, so a model whose power was never set fails the 10 kVA test in
         ''' UPSTable.GetDefaultModel and never matches a non-zero lookup.
         ''' </summary>
-        Private _KVA As New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.ValueDescriptor.ApparentPower, "Sn", "N0")
+        Private _KVA As New VelmeMex.DataTypes.TDoubleU(0, UnitTypes.ApparentPower, "Sn", "N0")
         Public Property KVA As Double
             Get
                 Return _KVA.Value
@@ -74,7 +74,7 @@ Namespace Products
         ''' Length, Width and Height all start at 0 and appear as "0" in the dimension texts until
         ''' set.
         ''' </summary>
-        Private _Length As New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.ValueDescriptor.Length, "L", "N0")
+        Private _Length As New VelmeMex.DataTypes.TDoubleU(0, UnitTypes.Length, "L", "N0")
         Public Property Length As Double
             Get
                 Return _Length.Value
@@ -84,7 +84,7 @@ Namespace Products
             End Set
         End Property
 
-        Private _Width As New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.ValueDescriptor.Length, "W", "N0")
+        Private _Width As New VelmeMex.DataTypes.TDoubleU(0, UnitTypes.Length, "W", "N0")
         Public Property Width As Double
             Get
                 Return _Width.Value
@@ -94,7 +94,7 @@ Namespace Products
             End Set
         End Property
 
-        Private _Height As New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.ValueDescriptor.Length, "H", "N0")
+        Private _Height As New VelmeMex.DataTypes.TDoubleU(0, UnitTypes.Length, "H", "N0")
         Public Property Height As Double
             Get
                 Return _Height.Value
@@ -104,7 +104,7 @@ Namespace Products
             End Set
         End Property
 
-        Private _Weight As New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.ValueDescriptor.Weight, "G", "N0")
+        Private _Weight As New VelmeMex.DataTypes.TDoubleU(0, UnitTypes.Weight, "G", "N0")
         Public Property Weight As Double
             Get
                 Return _Weight.Value

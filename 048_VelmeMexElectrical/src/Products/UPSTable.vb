@@ -52,7 +52,7 @@ Namespace Products
         ''' <summary>
         ''' Rated Voltage in [V].
         ''' </summary>
-        Private _RatedVoltage As New VelmeMex.DataTypes.TDoubleU(400, VelmeMex.Units.ValueDescriptor.Voltage, "Un", "N0", , , , , , , "Cat_Specific")
+        Private _RatedVoltage As New VelmeMex.DataTypes.TDoubleU(400, UnitTypes.Voltage, "Un", "N0", , , , , , , "Cat_Specific")
         Public Property RatedVoltage As Double
             Get
                 Return _RatedVoltage.Value
