@@ -205,7 +205,7 @@ Imports VelmeMex.Serialization
         ToThermalBridge.Psi = Psi
         ToThermalBridge.LibName = Description
         ToThermalBridge.Room = Room.ArchRoom
-        ToThermalBridge.ContactType = Architectural.Elements.SurfaceHeatingType.NotDefined
+        ToThermalBridge.ContactType = Architectural.Elements.SurfaceHeatingType.Undefined
         ToThermalBridge.AdjacentSpace = AdjacentSpace
     End Function
 

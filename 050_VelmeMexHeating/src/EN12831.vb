@@ -272,10 +272,10 @@ Public Class EN12831
 
         Select Case surface.HeatingType
 
-            Case SurfaceHeatingType.ExposedToOutside
+            Case SurfaceHeatingType.ToExterior
                 Return TSystem.Double.Round(room.Heating.EN12831Settings.ek, 3)
 
-            Case SurfaceHeatingType.AdjacentToUnheatedSpace
+            Case SurfaceHeatingType.ToUnheatedSpace
 
                 ' If the adjacent space is not a room of the project, control leaves the Select
                 ' and the final Return gives 0.
@@ -285,7 +285,7 @@ Public Class EN12831
 
                 End If
 
-            Case SurfaceHeatingType.AdjacentToGround
+            Case SurfaceHeatingType.ToGround
                 ' Each factor is rounded to 3 decimals before multiplying, so the product can
                 ' differ from the unrounded one. For example, 0.3333 becomes 0.333 first.
                 Dim fg1 = TSystem.Double.Round(room.fg1, 3)
@@ -295,7 +295,7 @@ Public Class EN12831
                 Return TSystem.Double.Round(fg1 * fg2 * gw, 3)
 
 
-            Case SurfaceHeatingType.AdjacentToHeatedSpace
+            Case SurfaceHeatingType.ToHeatedSpace_DifferentTemperature
                 If room.Project.GetRoom(surface.AdjacentSpace) IsNot Nothing Then
 
                     Return TSystem.Double.Round(room.fij(room.Project.GetRoom(surface.AdjacentSpace)), 3)
@@ -303,7 +303,7 @@ Public Class EN12831
                 End If
 
             ' Same-temperature neighbours exchange no heat, so they take no coefficient.
-            Case SurfaceHeatingType.AdjacentToSameTemperatureHeatedSpace
+            Case SurfaceHeatingType.ToHeatedSpace
 
                 Return 0
 
@@ -317,10 +317,10 @@ Public Class EN12831
 
         Select Case thermalBridge.ContactType
 
-            Case SurfaceHeatingType.ExposedToOutside
+            Case SurfaceHeatingType.ToExterior
                 Return TSystem.Double.Round(project.HeatingSettings.EN12831Settings.el, 3)
 
-            Case SurfaceHeatingType.AdjacentToUnheatedSpace
+            Case SurfaceHeatingType.ToUnheatedSpace
                 Dim adjacentRoom = project.Rooms.FirstOrDefault(Function(r) r.ArchRoom Is thermalBridge.AdjacentSpace)
 
                 If adjacentRoom Is Nothing Then
@@ -353,10 +353,10 @@ Public Class EN12831
         ' nothing.
         Select Case surface.HeatingType
 
-            Case SurfaceHeatingType.ExposedToOutside
+            Case SurfaceHeatingType.ToExterior
                 coeffText = "ek (" & L("correction factor for the exposure)", "διορθωτικός συντελεστής έκθεσης") & ")"
 
-            Case SurfaceHeatingType.AdjacentToUnheatedSpace
+            Case SurfaceHeatingType.ToUnheatedSpace
 
                 coeffText = "bu " & L("of the adjacent space", "του όμορου χώρου")
                 If surface.AdjacentSpace IsNot Nothing Then
@@ -365,15 +365,15 @@ Public Class EN12831
                     coeffText &= L("Not selected", "Δεν έχει επιλεγεί")
                 End If
 
-            Case SurfaceHeatingType.AdjacentToGround
+            Case SurfaceHeatingType.ToGround
 
                 coeffText = $"fg1·fg2·Gw = {room.fg1.ToString("N3")}·{room.fg2.ToString("N3")}·{room.gw.ToString("N3")} = {(room.fg1 * room.fg2 * room.gw).ToString("N3")}"
 
-            Case SurfaceHeatingType.AdjacentToHeatedSpace
+            Case SurfaceHeatingType.ToHeatedSpace_DifferentTemperature
 
                 coeffText = $"fij = (θint,i - θajd) / (θint,i - θe) = ({room.Thita_I.ToString("N0")} - {surface.AdjacentSpace.Thita_i.ToString("N0")}) / ({room.Thita_I.ToString("N0")} - {room.Project.HeatingSettings.THITA_e.ToString("N0")})"
 
-            Case SurfaceHeatingType.AdjacentToSameTemperatureHeatedSpace
+            Case SurfaceHeatingType.ToHeatedSpace
 
                 Return L("The surface is in contact with a heated space and therefore it does not take part in heat loss calculation.", "Η επιφάνεια είναι σε επαφή με θερμαινόμενο χώρο και άρα δε συμμετέχει στον υπολογισμό των θερμικών απωλειών.")
 
@@ -395,10 +395,10 @@ Public Class EN12831
 
         Select Case thermalBridge.ContactType
 
-            Case SurfaceHeatingType.ExposedToOutside
+            Case SurfaceHeatingType.ToExterior
                 coeffText = "el (" & L("correction factor for the exposure)", "διορθωτικός συντελεστής έκθεσης") & ")"
 
-            Case SurfaceHeatingType.AdjacentToUnheatedSpace
+            Case SurfaceHeatingType.ToUnheatedSpace
                 coeffText = "bu " & L("of the adjacent space", "του όμορου χώρου")
                 If thermalBridge.AdjacentSpace IsNot Nothing Then
                     coeffText &= " " & thermalBridge.AdjacentSpace.Name
@@ -471,7 +471,7 @@ Public Class EN12831
         Dim c = GetSurfaceCoefficient(room, surface)
 
         'Αν είναι σε επαφή με θερμαινόμενο χώρο, δεν συμμετέχει
-        If surface.HeatingType = SurfaceHeatingType.AdjacentToSameTemperatureHeatedSpace Then
+        If surface.HeatingType = SurfaceHeatingType.ToHeatedSpace Then
             ' Nothing in a Decimal function returns 0. The coefficient is computed above before
             ' this check, so GetSurfaceCoefficient still runs for these surfaces.
             Return Nothing
@@ -481,7 +481,7 @@ Public Class EN12831
 
         ' Ground surfaces replace their own U with Uequiv, and that value can throw for
         ' unsupported elements.
-        If surface.HeatingType = SurfaceHeatingType.AdjacentToGround Then
+        If surface.HeatingType = SurfaceHeatingType.ToGround Then
 
             u = TSystem.Double.Round(GetUEquiv(surface), 3)
 
@@ -562,7 +562,7 @@ Public Class EN12831
     <Obsolete("Από το παλιό πρότυπο. Έχει καταργηθεί. Χρησιμοποίησε την GetWallUequiv")>
     Public Shared Function GetWallUequivOld(wallSurface As Surface) As Decimal
 
-        If wallSurface.HeatingType <> SurfaceHeatingType.AdjacentToGround Then
+        If wallSurface.HeatingType <> SurfaceHeatingType.ToGround Then
             Throw New Exception("Uequiv only available for surfaces in contact with the ground")
         End If
 
@@ -578,7 +578,7 @@ Public Class EN12831
     <Obsolete("Από το παλιό πρότυπο. Έχει καταργηθεί. Χρησιμοποίησε την GetSlabUEquiv")>
     Public Shared Function GetSlabUEquivOld(groundSurface As Surface) As Decimal
 
-        If groundSurface.HeatingType <> SurfaceHeatingType.AdjacentToGround Then
+        If groundSurface.HeatingType <> SurfaceHeatingType.ToGround Then
 
             Throw New Exception("Uequiv only available for surfaces in contact with the ground")
 

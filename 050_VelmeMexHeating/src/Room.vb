@@ -770,7 +770,7 @@ Public Class Room
 
     Public Function Sk_Ak_Uk_ek() As Decimal
 
-        Dim sum_Sk_Ak_Uk_ek = (From s In Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.OutdoorAir)
+        Dim sum_Sk_Ak_Uk_ek = (From s In Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.ToExterior)
                                Select EN12831.GetSurfaceSubTotal(Me, s)).Sum
 
         Dim result = TSystem.Double.Round(CDbl(sum_Sk_Ak_Uk_ek), 2)
@@ -781,7 +781,7 @@ Public Class Room
     Public Function Sl_Psil_ll_el() As Decimal
         ' Only thermal bridges whose ContactType equals OutdoorAir count toward Η,T,ie.
         ' Unheated ones go to Sl_Psil_ll_bu instead.
-        Dim sum_Sl_Psil_ll_el = TSystem.Double.Round(CDbl((From b In Me.ArchRoom.ThermalBridges Where b.ContactType = Architectural.Elements.SurfaceHeatingType.OutdoorAir
+        Dim sum_Sl_Psil_ll_el = TSystem.Double.Round(CDbl((From b In Me.ArchRoom.ThermalBridges Where b.ContactType = Architectural.Elements.SurfaceHeatingType.ToExterior
                                                            Select EN12831.GetThermalBridgeSubTotal(Me.Project, b)).Sum), 3)
         Return sum_Sl_Psil_ll_el
     End Function
@@ -829,7 +829,7 @@ Public Class Room
     Private _Bu_CalculationMode As New TInteger(CInt(Bu_Calculation_Modes.UserDefined), "", "", Decimal.MinValue, Decimal.MaxValue, 1, "", "EN12831 7.1.2 p15-16", True, "", SchemaInfo.PropType.Standard, "")
 
     Private Function Sk_Ak_Uk_bu() As Decimal
-        Dim sum = (From s In Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.Unheated)
+        Dim sum = (From s In Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.ToUnheatedSpace)
                    Select EN12831.GetSurfaceSubTotal(Me, s)).Sum
 
         Dim result = TSystem.Double.Round(CDbl(sum), 2)         ''2015, page 40
@@ -838,14 +838,14 @@ Public Class Room
     End Function
 
     Private Function Sl_Psil_ll_bu() As Decimal
-        Dim sum = (From b In Me.ArchRoom.ThermalBridges Where b.ContactType = Architectural.Elements.SurfaceHeatingType.Unheated Select EN12831.GetThermalBridgeSubTotal(Me.Project, b)).Sum
+        Dim sum = (From b In Me.ArchRoom.ThermalBridges Where b.ContactType = Architectural.Elements.SurfaceHeatingType.ToUnheatedSpace Select EN12831.GetThermalBridgeSubTotal(Me.Project, b)).Sum
         ''''Sl_Psil_ll_bu β = 1  by definition 
         Dim Sl_Psi_ll_bu = TSystem.Double.Round(CDbl(sum), 3)
         Return Sl_Psi_ll_bu
     End Function
 
     Private Function H_T_ig() As Decimal
-        Dim igSurfaces = Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.InterimFloor)
+        Dim igSurfaces = Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.ToGround)
 
         Dim adjacent_space_surfaces_sum = igSurfaces.Sum(Function(s) EN12831.GetSurfaceSubTotal(Me, s))
 
@@ -891,7 +891,7 @@ Public Class Room
     End Property
 
     Private Function H_T_ij() As Decimal
-        Dim surfs = Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.AdjacentSpace)
+        Dim surfs = Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.ToHeatedSpace_DifferentTemperature)
         Dim sum_surfs = surfs.Sum(Function(s) EN12831.GetSurfaceSubTotal(Me, s))
         Return TSystem.Double.Round(CDbl(sum_surfs), 3)
     End Function
@@ -927,7 +927,7 @@ Public Class Room
         Get
             ' This counts outdoor-air opening surfaces, not walls, so two windows in one wall
             ' already count as 2.
-            Dim sous = Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.OutdoorAir).Where(Function(s) s.IsOpening).Count
+            Dim sous = Me.GetSurfaces(Architectural.Elements.SurfaceHeatingType.ToExterior).Where(Function(s) s.IsOpening).Count
             Dim ei As Double = 0
             ' With no openings, None and Moderate give 0 and Heavy gives 0.01. A shielding
             ' class not listed here gives 0, which makes infiltration 0.

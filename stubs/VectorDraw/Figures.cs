@@ -564,6 +564,13 @@ namespace VectorDraw.Professional.vdFigures
             return new gPoints { a, b, c, d };
         }
         public override double Area() { return Math.Abs(Width * Height); }
+        /// <summary>The rectangle as a closed polyline through its four corners, from InsertionPoint on.</summary>
+        public vdPolyline AsPolyline()
+        {
+            var p = new vdPolyline(Document, GetDefinitionPoints());
+            p.Flag = VdConstPlineFlag.PlFlagCLOSE;
+            return p;
+        }
         public override double Length() { return 2 * (Math.Abs(Width) + Math.Abs(Height)); }
         public override void Transformby(Matrix m)
         {

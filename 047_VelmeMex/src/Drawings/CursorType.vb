@@ -202,6 +202,8 @@ Public Enum CursorType
     [Error] = Invalid
     FobidenSmall = Forbidden
     Poof = Invalid
+    ''' <summary>The busy cursor, while a drawing is being built.</summary>
+    Wait = 48
     Cut = Apart
     GripPointWhite = OverGrip
     Grip = OverGrip

@@ -160,6 +160,38 @@ Public Class Document
     Return result
   End Function
 
+  ''' <summary>
+  ''' The group placed in this document for the element (see FiguresGroup.AddToDocument), or
+  ''' Nothing when the element has none.
+  ''' </summary>
+  Public Function GetGroup(element As Object) As FiguresGroup
+    If element Is Nothing Then Return Nothing
+    Dim group As FiguresGroup = Nothing
+    _groups.TryGetValue(element, group)
+    Return group
+  End Function
+
+  ''' <summary>
+  ''' The layer of that name, added to the document when it has none yet.
+  ''' </summary>
+  Public Function AddLayer(name As String) As vdLayer
+    Return GetLayer(name)
+  End Function
+
+  ''' <summary>
+  ''' Writes the document to a PDF file at filename; False when it cannot be written.
+  ''' </summary>
+  Public Function ExportAsPDF(filename As String) As Boolean
+    Return _vdDoc.SaveAs(filename)
+  End Function
+
+  ''' <summary>
+  ''' Saves the document as a drawing file at filename, in the AutoCAD version asked for.
+  ''' </summary>
+  Public Function SaveAs(filename As String, Optional version As Constants.AutoCADVersions = Constants.AutoCADVersions.DWG2007) As Boolean
+    Return Export.SaveAsDWG(_vdDoc, filename)
+  End Function
+
   Public Sub RemoveFigures(figs As IEnumerable(Of vdFigure))
     For Each f In figs.ToList()
       Entities.RemoveItem(f)

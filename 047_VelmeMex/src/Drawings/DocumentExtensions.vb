@@ -62,6 +62,7 @@ Public Module DocumentExtensions
 
     Cursors.Add(CursorType.SizeNESW, New CursorTuple(System.Windows.Forms.Cursors.SizeNESW, System.Windows.Forms.Cursors.SizeNESW))
     Cursors.Add(CursorType.SizeNWSE, New CursorTuple(System.Windows.Forms.Cursors.SizeNWSE, System.Windows.Forms.Cursors.SizeNWSE))
+    Cursors.Add(CursorType.Wait, New CursorTuple(System.Windows.Forms.Cursors.WaitCursor, System.Windows.Forms.Cursors.WaitCursor))
   End Sub
 
   Private Function GetCursorTuple(blackImage As String, Optional whiteImage As String = Nothing) As CursorTuple

@@ -527,8 +527,8 @@ Namespace Elements
 
                 p1_base = New Point(6 * Me.I1, Me.t1, 0)
                 p1_base.Y *= tolerance_p1 ' Shift the point vertically
-                p5 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p1 * Me.I1)
-                p6 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p2 * Me.I3)
+                p5 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p1 * Me.I1)
+                p6 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p2 * Me.I3)
 
                 Select Case ProtectionFunction
                     Case MCCBProtectionFunctions.LI, MCCBProtectionFunctions.I
@@ -536,8 +536,8 @@ Namespace Elements
 
                     Case MCCBProtectionFunctions.LSI
                         If I2 < I3 Then
-                            p7 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p2 * Me.I2)
-                            p5 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p1 * Me.I1)
+                            p7 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p2 * Me.I2)
+                            p5 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p1 * Me.I1)
                             p8 = New Point(tolerance_p2 * Me.I2, tolerance_p1 * Me.t2, 0)
                             p6.X = tolerance_p2 * Me.I3
                             p6.Y = tolerance_p1 * Me.t2
@@ -548,8 +548,8 @@ Namespace Elements
                                 Case MCCBTimeDelay.t_is_k_to_I_square
                                     Dim p1_curve As New Point(8 * Me.I1, Me.t2, 0)
                                     p1_curve.Y *= tolerance_p1
-                                    p8 = p1_curve.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p2 * Me.I2)
-                                    p6 = p1_curve.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p2 * Me.I3)
+                                    p8 = p1_curve.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p2 * Me.I2)
+                                    p6 = p1_curve.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p2 * Me.I3)
                             End Select
 
                             Return New ExtendedList(Of Point) From {p1, p5, p7, p8, p6, p2, p3, p4}
@@ -579,8 +579,8 @@ Namespace Elements
                 'Find new p1 coordinates, below the original p1
                 p1_base = New Point(6 * Me.I1, Me.t1, 0)
                 p1_base.Y *= tolerance_t ' Shift the point vertically
-                p3 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p1 * Me.I1)
-                p4 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p2 * Me.I3)
+                p3 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p1 * Me.I1)
+                p4 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p2 * Me.I3)
 
                 Select Case ProtectionFunction
                     Case MCCBProtectionFunctions.LI, MCCBProtectionFunctions.I
@@ -588,8 +588,8 @@ Namespace Elements
 
                     Case MCCBProtectionFunctions.LSI
                         If I2 < I3 Then
-                            p6 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_I2 * Me.I2)
-                            p3 = p1_base.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p1 * Me.I1)
+                            p6 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_I2 * Me.I2)
+                            p3 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p1 * Me.I1)
                             p5 = New Point(tolerance_I2 * Me.I2, tolerance_t * Me.t2, 0)
                             p4.X = tolerance_p2 * Me.I3
                             p4.Y = tolerance_t * Me.t2
@@ -600,8 +600,8 @@ Namespace Elements
                                 Case MCCBTimeDelay.t_is_k_to_I_square
                                     Dim p1_curve As New Point(8 * Me.I1, Me.t2, 0)
                                     p1_curve.Y *= tolerance_t
-                                    p5 = p1_curve.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_I2 * Me.I2)
-                                    p4 = p1_curve.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, tolerance_p2 * Me.I3)
+                                    p5 = p1_curve.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_I2 * Me.I2)
+                                    p4 = p1_curve.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p2 * Me.I3)
                             End Select
 
                             Return New ExtendedList(Of Point) From {p1, p3, p6, p5, p4, p2}
@@ -736,7 +736,7 @@ Namespace Elements
                         '         \ |p_Shifted(1)
                         '          \|
                         '           \
-                        p2_Shifted(0) = p1_Original.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, p1_Shifted_0.X)
+                        p2_Shifted(0) = p1_Original.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, p1_Shifted_0.X)
 
                     Else
                         ' p1_original and p2_Orginal curve are not aligned 
@@ -826,7 +826,7 @@ Namespace Elements
                         '         \ |p_Shifted(1)
                         '          \|
                         '           \
-                        p2_Shifted(0) = p1_Original.OnSameCurve(Point.CurveFormulas.ThermalMagnetic, p1_Shifted_0.X)
+                        p2_Shifted(0) = p1_Original.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, p1_Shifted_0.X)
 
                     Else
                         ' p1_original and p2_Orginal curve are not aligned 

@@ -569,7 +569,7 @@ Namespace Elements
 			Dim symbols As New List(Of Libraries.Symbol)
 			symbols.AddRange(IncomerCircuit.GetSinglelineSymbols())
 			For Each element As BusbarElement In MainBusbar.GetBusBarElementsRecursive
-				For Each sym As Symbol In element.GetSinglelineSymbols()
+				For Each sym As Libraries.Symbol In element.GetSinglelineSymbols()
 					If Not symbols.Contains(sym) Then symbols.Add(sym)
 				Next
 			Next

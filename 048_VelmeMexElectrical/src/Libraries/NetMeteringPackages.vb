@@ -78,7 +78,7 @@ Public Class NetMeteringPackages
     ''' Matches on manufacturer equality and an exact phase count. The result is sorted by
     ''' RatedPower, lowest first.
     ''' </summary>
-    Public ReadOnly Property GetManufacturerPackages(m As Manufacturer, phases As Integer) As ExtendedList(Of NetMeteringPackage)
+    Default Public ReadOnly Property GetManufacturerPackages(m As Manufacturer, phases As Integer) As ExtendedList(Of NetMeteringPackage)
         Get
             Dim l = New ExtendedList(Of NetMeteringPackage)
             For Each s As NetMeteringPackage In _NetMeteringPackages
@@ -95,7 +95,7 @@ Public Class NetMeteringPackages
     ''' Single-phase packages come first, then three-phase, and each group is sorted on its own.
     ''' Packages with any other phase count are left out.
     ''' </summary>
-    Public ReadOnly Property GetManufacturerPackages(m As Manufacturer) As ExtendedList(Of NetMeteringPackage)
+    Default Public ReadOnly Property GetManufacturerPackages(m As Manufacturer) As ExtendedList(Of NetMeteringPackage)
         Get
             Dim l = GetManufacturerPackages(m, 1)
             l.AddRange(GetManufacturerPackages(m, 3))

@@ -277,8 +277,8 @@ Public Class PVInverterModel
         invHousing.Label = "012"
         res.Add(invHousing)
         ''draw controller
-        Dim vrt0 As Vertex = invHousing.VertexList(0)
-        Dim vrt2 As Vertex = invHousing.VertexList(2)
+        Dim vrt0 As VectorDraw.Geometry.Vertex = invHousing.VertexList(0)
+        Dim vrt2 As VectorDraw.Geometry.Vertex = invHousing.VertexList(2)
         ' This line runs from vertex 0 to vertex 2 of the housing polyline, and the "=" and "~"
         ' marks are offset from those two vertices.
         Dim ControlPanel As New vdPolyline(Document, New gPoints({vrt0, vrt2}))

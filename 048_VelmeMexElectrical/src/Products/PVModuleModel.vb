@@ -237,7 +237,7 @@ Namespace Products
                                    position As PVModulePosition, tiltDegrees As Double, rows As Integer, cols As Integer, clearance As Double) As List(Of vdFigure)
 
             Dim list = New List(Of vdFigure)
-            Dim tilt = Angle.DToR(tiltDegrees)
+            Dim tilt = VelmeMex.Geometry.Angle.DToR(tiltDegrees)
             Dim CH = Units.ConvertDimensionsToLength(PVModuleTable.Width, lengthUnit)
             ' In plan, the sloping edge shows foreshortened by cos(tilt). For example, 1700 mm at
             ' 30° appears as about 1472 mm.
@@ -258,7 +258,7 @@ Namespace Products
             For j = 1 To rows
 
                 For i = 1 To cols
-                    Dim r = New Rectangle(p11, CH, CV, 0)
+                    Dim r = New VelmeMex.Geometry.Rectangle(p11, CH, CV, 0)
                     Dim pl = r.ToVdPolyline(document, penColor, VdConstLineWeight.LW_0, moduleColors(i - 1, j - 1).A)
                     pl.HatchProperties.FillColor.AlphaBlending = moduleColors(i - 1, j - 1).B
                     pl.Label = "012"
@@ -323,7 +323,7 @@ Namespace Products
             Dim LCol = Cols * w + (Cols - 1) * Clearance
             Dim LRow = Rows * h + (Rows - 1) * Clearance
 
-            Dim p0 = Point.Zero
+            Dim p0 = VelmeMex.Geometry.Point.Zero
             Dim p1 = p0.Polar(System.Math.PI, LCol / 2)
             Dim p11 = p1
 
@@ -392,7 +392,7 @@ Namespace Products
 
             ' The tilt must run before the shading is added, so the shadow stays flat on the
             ' ground.
-            Dim tilt = Angle.DToR(TiltDegrees)
+            Dim tilt = VelmeMex.Geometry.Angle.DToR(TiltDegrees)
             Dim mtx1 = New VectorDraw.Geometry.Matrix
             mtx1.RotateXMatrix(tilt)
             For Each f In list
@@ -434,11 +434,11 @@ Namespace Products
             End If
 
             ' converting degrees to radians
-            Dim alti = Angle.DToR(sunPos.Altitude) ' radians
-            Dim azim = Angle.DToR(sunPos.Azimuth) ' radians
-            Dim north = Angle.DToR(NorthDegrees)
-            Dim rot = Angle.DToR(RotationDegrees)
-            Dim ti = Angle.DToR(TiltDegrees)
+            Dim alti = VelmeMex.Geometry.Angle.DToR(sunPos.Altitude) ' radians
+            Dim azim = VelmeMex.Geometry.Angle.DToR(sunPos.Azimuth) ' radians
+            Dim north = VelmeMex.Geometry.Angle.DToR(NorthDegrees)
+            Dim rot = VelmeMex.Geometry.Angle.DToR(RotationDegrees)
+            Dim ti = VelmeMex.Geometry.Angle.DToR(TiltDegrees)
 
             Dim pArr = New Point(Warray / 2 * Math.Cos(rot), Warray / 2 * Math.Sin(rot), 0, -1, -1)
 

@@ -182,7 +182,7 @@ Namespace Reports
                             Case i.B = ImageHook
                                 oTable.AddCell(i.A, BackColor:=Nothing)
 
-                                Dim oImage As New Documents.Image(Utils.ImageFromBase64(i.C), 3, False, Style.HorizontalAlignments.Center)
+                                Dim oImage As New Documents.Image(VelmeMex.Imaging.Utils.ImageFromBase64(i.C), 3, False, Style.HorizontalAlignments.Center)
 
                                 ' The image cell spans the three value columns and i.D rows, so
                                 ' the next i.D - 1 rows must be RowSpanTail rows that add only
@@ -383,7 +383,7 @@ Namespace Reports
                     ' dictionary holds only strings. D holds the full line count, which
                     ' AddElements uses as the row span. If Description is empty, no image row is
                     ' added.
-                    pl.Add(q(npl(i), ImageHook, Utils.ImageToBase64(GB.InstallationMethodItemNoImage), npl.Count.ToString))
+                    pl.Add(q(npl(i), ImageHook, VelmeMex.Imaging.Utils.ImageToBase64(GB.InstallationMethodItemNoImage), npl.Count.ToString))
 
                 Else
                     ' D counts the rows left, this one included. AddElements reads only column A

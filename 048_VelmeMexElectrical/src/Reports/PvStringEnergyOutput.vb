@@ -261,7 +261,7 @@ Public Class PvStringEnergyOutput
         ' pass adds one label cell and one value cell, which fills one row of the two-column
         ' table.
         For i = 1 To 12
-            Dim monthStr As String = Base.GetMonthName(i, VelmeMex.Applications.Application.Current.Language)
+            Dim monthStr As String = VelmeMex.Localization.Base.GetMonthName(i, VelmeMex.Applications.Application.Current.Language)
             t.AddCell(monthStr, _document.GetStyle("SmallLabel"), , Style.HorizontalAlignments.Left)
             Dim valueStr As String = pvString.GetEnergyOutputOfMonth(i).ToString("N0")
             t.AddCell(valueStr, _document.GetStyle("SmallSymbol"), , Style.HorizontalAlignments.Right)

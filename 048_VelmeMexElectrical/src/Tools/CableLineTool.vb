@@ -37,7 +37,7 @@ Class CableLineTool
     Public Event UpdateVisualisedToolset As Architectural.Tools.ITool.UpdateVisualisedToolsetEventHandler Implements Architectural.Tools.ITool.UpdateVisualisedToolset
     Public Event Deactivate(ByVal Selection As List(Of Element)) Implements Architectural.Tools.ITool.Deactivate
 
-    Private _MouseCursor As CursorType = CursorType.CURSOR_CROSS
+    Private _MouseCursor As CursorType = CursorType.Pencil
     Private _StatusLabel As System.Windows.Forms.Label
     Private document As vdDocument
     Private _vd As vdFramedControl
@@ -150,13 +150,13 @@ Class CableLineTool
         Dim tool As OptionButton = Nothing
         Select Case _Mode
             Case Mode.CreateLine
-                SetCursor(CursorType.DRAW_PLINE)
+                SetCursor(CursorType.Pencil)
                 tool = Toolset.GetTool("CreateCable")
             Case Mode.AddVertex
-                SetCursor(CursorType.CURSOR_PLINE_VERTEX_ADD)
+                SetCursor(CursorType.AddPlineVertex)
                 tool = Toolset.GetTool("CableAddVertex")
             Case Mode.DeleteVertex
-                SetCursor(CursorType.CURSOR_PLINE_VERTEX_DELETE)
+                SetCursor(CursorType.DeletePlineVertex)
                 tool = Toolset.GetTool("CableDeleteVertex")
         End Select
         If tool IsNot Nothing Then
@@ -243,7 +243,7 @@ Class CableLineTool
         _CableLine.PenWidth = _Project.ToolSettings.CableLinePenWidth
         _CableLine.LineType = _Project.ToolSettings.CableLineType
         _StatusLabel.Text = _Strings.LocalizedString("CreateNewCableLine")
-        SetCursor(CursorType.DRAW_PLINE)
+        SetCursor(CursorType.Pencil)
         _Points.Clear()
         For Each rInfo In _RoomInfo.Values
             rInfo.LockedStibada = Nothing
@@ -1230,9 +1230,9 @@ Class CableLineTool
         ' The threshold is in screen pixels converted to drawing units, so it stays the same size
         ' on screen. Example: 8 pixels at a pixel size of 0.01 gives 0.08.
         Dim lSensitivity As Double = _Project.Building.DefaultValues.PointProximityThresholdPixels * document.ActiveLayOut.PixelSize
-        SetCursor(CursorType.DRAW_PLINE)
+        SetCursor(CursorType.Pencil)
         If _SuggestedPath IsNot Nothing AndAlso _SuggestedPath.IsSelectPoint(ret) Then
-            SetCursor(CursorType.CURSOR_HAND)
+            SetCursor(CursorType.Pan)
             ret.Type = aPoint.PointType.SuggestedPath
             Exit Sub
         End If
@@ -1659,7 +1659,7 @@ Class CableLineTool
     End Sub
 
     Private Sub ContextMenu_Opened(sender As Object, e As EventArgs)
-        SetCursor(CursorType.CURSOR_STANDARD)
+        SetCursor(CursorType.Arrow)
     End Sub
 
     ''' <summary>

@@ -49,7 +49,7 @@ Friend Class EquipmentTool
 
 #Region "Fields"
 
-    Private _MouseCursor As CursorType = CursorType.DrawEquipment
+    Private _MouseCursor As CursorType = CursorType.Pencil
     Private _Name As String
     Private _StatusLabel As System.Windows.Forms.Label
 
@@ -152,7 +152,7 @@ Friend Class EquipmentTool
     ''' </summary>
     Public Sub Reset() Implements Architectural.Tools.ITool.Reset
         _StatusLabel.Text = _Strings.LocalizedString("CreateNewPV_String")
-        SetCursor(CursorType.Create)
+        SetCursor(CursorType.Add)
         _Points.Clear()
         _ContextMenuIsVisible = False
         RedrawDocument()
@@ -575,7 +575,7 @@ Friend Class EquipmentTool
             _ContextMenuIsVisible = True
             ' The menu opens at the screen cursor position. ContextMenu_Opening then picks which
             ' items to show.
-            _ContextMenu.Show(Cursor.Position)
+            _ContextMenu.Show(System.Windows.Forms.Cursor.Position)
 
 
         Else

@@ -558,7 +558,7 @@ Public Class PV_StringTool
 	End Function
 
 	Private Function GetActionDrawFigures_Delete(pt As aPoint) As List(Of vdPrimaries.vdFigure)
-		SetCursor(CursorType.Prohibited)
+		SetCursor(CursorType.Forbidden)
 
 		Dim pVStringFloorPlan As PVStringFloorPlan = _project.Building.Elements.OfType(Of PVStringFloorPlan)().
 											FirstOrDefault(Function(pv) pv.IsPointInside(pt, 0.05))
@@ -579,7 +579,7 @@ Public Class PV_StringTool
 	End Function
 
 	Private Function GetActionDrawFigures_Move(pt As aPoint) As List(Of vdPrimaries.vdFigure)
-		SetCursor(CursorType.MovePanel)
+		SetCursor(CursorType.MovingObject)
 		If mouseDownPoint Is Nothing Then Return GetActionDrawFigures_Move_NoMouseDown(pt)
 		Return GetActionDrawFigures_Move_MouseDown(pt)
 	End Function
@@ -661,7 +661,7 @@ Public Class PV_StringTool
 	Private _Strings As LocalizedStrings
 	Public Event UndoableCommand(cmd As Undo.Command) Implements Architectural.Tools.ITool.UndoableCommand
 	Public Event UpdateVisualisedToolset(obj As Object, activateContextTab As Boolean) Implements Architectural.Tools.ITool.UpdateVisualisedToolset
-	Private _MouseCursor As CursorType = CursorType.Panning
+	Private _MouseCursor As CursorType = CursorType.Pan
 	Public Event Deactivate(addToSelection As List(Of Element)) Implements Architectural.Tools.ITool.Deactivate
 	Private _StatusLabel As System.Windows.Forms.Label
 	Private document As vdObjects.vdDocument

@@ -33,7 +33,7 @@ Public Class frmWizardCreatePanel
         ' "Electrical\frmWizardCreatePanel_" followed by the language code. It must be loaded
         ' before CreateLoadsTable, because that method reads its row names from _Strings.
         _Strings = New LocalizedStrings(String.Format("Electrical\{0}_{1}", Name, Applications.Application.Current.Language))
-        Util.Localize(Me, _Strings, False)
+        VelmeMex.Localization.WindowsForms.Util.Localize(Me, _Strings, False)
         Fonts.SetFont(Me, True)
         ActivePinakas = pinakas
         Elec_Settings = ElectricalSettings
@@ -250,7 +250,7 @@ Public Class frmWizardCreatePanel
         ' Only these columns are localized and displayed. TypeIndex and CableMinMm2 stay hidden.
         Dim ColNames = {"NAME", "HOWMANY_L1", "HOWMANY_L2", "HOWMANY_L3", "kW", "COSF"}
         Dim columns = Grids.GetColumns(GridCircuits.Name, ColNames)
-        Util.LocalizeGridCaptionsAndToolTips(columns, _Strings)
+        VelmeMex.Localization.WindowsForms.Util.LocalizeGridCaptionsAndToolTips(columns, _Strings)
         With e.Layout.Bands(0)
             .Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
             .Override.RowSelectorNumberStyle = Infragistics.Win.UltraWinGrid.RowSelectorNumberStyle.ListIndex

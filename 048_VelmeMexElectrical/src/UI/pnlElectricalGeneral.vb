@@ -436,7 +436,7 @@ Public Partial Class pnlElectricalGeneral
                                                        ' under "Def" plus the name. For example,
                                                        ' Transformers also gets DefTransformers.
                                                        ' SetNodeAppearanceAsDefault relies on this pairing.
-                                                       lImageList.Images.Add($"Def{c.ToString}", Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.LowerRight))
+                                                       lImageList.Images.Add($"Def{c.ToString}", VelmeMex.Imaging.Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.LowerRight))
                                                    End Sub)
         Return lImageList
     End Function

@@ -229,7 +229,7 @@ Public Class pnlPinakasSelectivity
         ' therefore left with an empty chart plus the watermark.
         _pnlDistribution.VdDocument.Document.Model.Entities.RemoveAll()
 
-        _pnlDistribution.SetVdCursor(Drawings.CursorType.WaitCursor)
+        _pnlDistribution.SetVdCursor(Drawings.CursorType.Wait)
         ' Selectivity curves are drawn only for low-voltage boards.
         If ActiveBusbarElement.Pinakas IsNot Nothing AndAlso ActiveBusbarElement.Pinakas.NodeVoltageType = NodeTypeID.LowVoltage Then
             _CharacteristicsCurver.DrawSelectivityDesignWithForm(ActiveBusbarElement, ActiveProject)

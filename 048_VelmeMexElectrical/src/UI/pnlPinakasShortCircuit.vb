@@ -293,7 +293,7 @@ Public Class pnlPinakasShortCircuit
         Get
             ' Example: project code "P12" and node "DB1" give
             ' "P12_DB1_short-circuit-calculation-drawing".
-            Return Util.FileSystem _
+            Return Global.VelmeMex.FileSystem _
                 .RemoveBadCharactersFromFileName(
                     $"{ActiveProject.Code}_{ActiveNode.ShortName}_short-circuit-calculation-drawing")
         End Get

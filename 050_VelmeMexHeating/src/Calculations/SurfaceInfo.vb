@@ -37,7 +37,7 @@ Namespace Calculations
       Dim heatingRoom As Room = project.GetRoom(s.Room)
       AddProperty("Additional coefficient", "Πρόσθετος συντελεστής", EN12831.GetSurfaceCoefficient(heatingRoom, s).ToString("N3"))
       info.Add(EN12831.GetSurfaceCoefficientExplanation(heatingRoom, s))
-      If s.HeatingType = SurfaceHeatingType.ContactWithGround Then AddGroundInfo()
+      If s.HeatingType = SurfaceHeatingType.ToGround Then AddGroundInfo()
       info.Add("")
       ' A heated basement shows the equivalent U from EN12831.GetUEquiv instead of the surface U.
       Dim U As Double = If(s.ContactType = SurfaceContactType.HeatedBasement, CDbl(EN12831.GetUEquiv(s)), s.U)

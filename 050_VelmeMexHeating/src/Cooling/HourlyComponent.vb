@@ -36,7 +36,7 @@ Namespace Cooling
 
         Public Function Tabulated(items As IEnumerable(Of HourlyComponent)) As String
             ' Power values are shown in watts by default.
-            Return Tabulated(items.Select(Function(i) i.ToResultRow(Units.Power.Watts)))
+            Return Tabulated(items.Select(Function(i) i.ToResultRow(Units.Power.Watt)))
         End Function
 
         Public Function Tabulated(items As IEnumerable(Of HourlyComponentTableRow)) As String
@@ -181,7 +181,7 @@ Namespace Cooling
             If (notFound) Then
                 decimals = 0
                 unit = Units.UnitConverter.GetUnitDescription(powerUnit, False)
-                values = values.Select(Function(v) Units.UnitConverter.ConvertPower(v, Units.Power.Watts, powerUnit)).ToArray()
+                values = values.Select(Function(v) Units.UnitConverter.ConvertPower(v, Units.Power.Watt, powerUnit)).ToArray()
             End If
             ToResultRow = New HourlyComponentTableRow(Me.Month, Me.Key, Me.GroupName, Me.Name, Me.Symbol, unit, values, decimals)
         End Function

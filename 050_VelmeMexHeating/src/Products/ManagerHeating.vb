@@ -323,7 +323,7 @@ Namespace Products
 			Dim type As Type = tables(0).GetType
 			' Settings are loaded again on every call, and the default product footer is taken
 			' from them.
-			Dim Settings As Settings = Settings.Load()
+			Dim Settings As VelmeMex.Reports.Settings = VelmeMex.Reports.Settings.Load()
 			Select Case True
 				Case type Is GetType(AirDiffuserTable)
 					Return New Reports.AirDiffusersList(Doc, tables, Settings.GetDefaultProductReportFooter)

@@ -21,7 +21,7 @@ Namespace Reports
 
 		Private _strings As LocalizedStrings
 		Private _doc As Document
-		Private _RS As Settings
+		Private _RS As VelmeMex.Reports.Settings
 		Private _project As HeatingProject
 
 		Public Event FillStatusChanged As IDeferredProduction.FillStatusChangedEventHandler Implements IDeferredProduction.FillStatusChanged

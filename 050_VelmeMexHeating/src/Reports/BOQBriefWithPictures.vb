@@ -40,7 +40,7 @@ Public Class BOQBriefWithPictures
 
 
 #Region " » Methods "
-    Public Sub FillContent()
+    Public Sub FillContent() Implements IDeferredProduction.FillContent
         ' Clearing first lets FillContent be called again to rebuild the section instead of
         ' appending a second copy.
         Content.Clear()

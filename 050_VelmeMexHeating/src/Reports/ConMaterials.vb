@@ -45,7 +45,7 @@ Public Class ConMaterials
 #End Region
 
 #Region " » Methods "
-    Public Sub FillContent()
+    Public Sub FillContent() Implements IDeferredProduction.FillContent
         Content.Clear()
         'initialize header/footer of pages
         InitializeHeaderFooter()

@@ -53,7 +53,7 @@ Namespace Reports
         End Sub
 
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first lets FillContent run again without duplicating the content.
             Content.Clear()
             InitializeHeaderFooter()
@@ -270,7 +270,7 @@ Namespace Reports
             Return MyBase.GetHeaderTableForProjectReport(_doc, labels, values)
         End Function
 
-        Public Sub InitializeHeaderFooter() Implements IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             Dim pageStr As String = Applications.SimpleLocalization.L("Page", "Σελίδα")
             Dim fromStr As String = Applications.SimpleLocalization.L("from", "από")
 

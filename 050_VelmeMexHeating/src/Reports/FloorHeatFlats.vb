@@ -18,7 +18,7 @@ Namespace Reports
         Implements IDeferredProduction
         Private _strings As LocalizedStrings
         Dim _doc As Document
-        Dim _RS As Reports.Settings
+        Dim _RS As VelmeMex.Reports.Settings
         Dim _project As HeatingProject
 
         ''' <summary>
@@ -50,13 +50,13 @@ Namespace Reports
             _unitV = Units.UnitConverter.GetUnitDescription(_project.Units.Unit_Velocity)
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first lets FillContent run again without duplicating the tables.
             Content.Clear()
             InitializeHeaderFooter()
             Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, _strings.LocalizedString("%%Project%%"), String.Concat(_RS.Office, " ", _project.Name)))
             Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
-            For Each fl As Flat In _project.Building.Flats
+            For Each fl As Architectural.Elements.Flat In _project.Building.Flats
                 Content.Add(New Bookmark($"{Title}, {fl.Name} ", _doc.Styles(3)))
                 Content.Add(GetHeaderTable()) ' ANAΓΝΩPΙΣΤΙΚΟΣ ΠΙΝΑΚΑΣ HEADER
                 Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
@@ -70,14 +70,14 @@ Namespace Reports
             Next
         End Sub
 
-        Private Function FlatUFPipeRoutes(flat As Flat) As List(Of PipeRoute)
+        Private Function FlatUFPipeRoutes(flat As Architectural.Elements.Flat) As List(Of PipeRoute)
             ' A route is kept if any of its circuits lies in the flat, and then all of its
             ' circuits are listed. Circuits with no room give Nothing and never match.
             Return _project.PipeRoutes.Where(Function(pr) pr.RouteType = Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit).Cast(Of PipeRoute).Where(Function(pr) pr.UnderFloorCircuits.Any(Function(uc) uc.Room?.ArchRoom.Flat Is flat)).ToList
         End Function
 
         ' ΔΗΜΙΟΥΡΓΙΑ ΠΙΝΑΚΑ Q/T
-        Private Function GetBodyTable(flat As Flat) As Table
+        Private Function GetBodyTable(flat As Architectural.Elements.Flat) As Table
             Dim levelName = ""
             ' Only the first floor names the level. A flat with no floors shows an empty level
             ' cell.

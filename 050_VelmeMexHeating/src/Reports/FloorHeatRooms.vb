@@ -64,7 +64,7 @@ Public Class FloorHeatRooms
     End Sub
 
     'summary Fills in the section 'content </summary>
-    Public Sub FillContent()
+    Public Sub FillContent() Implements VelmeMex.Documents.IDeferredProduction.FillContent
         ' Clearing first means calling FillContent again rebuilds the section instead of appending
         ' a second copy.
         MyBase.Content.Clear()

@@ -167,7 +167,7 @@ Namespace Reports
                 Dim orientation As String
                 ' Unheated surfaces are left out of both the rows and the totals. The row number
                 ' counts only the surfaces listed.
-                For Each Sf As Architectural.Elements.Surface In Room.Surfaces.Where(Function(s As Architectural.Elements.Surface) s.HeatingType <> Architectural.Elements.SurfaceHeatingType.UnHeated)
+                For Each Sf As Architectural.Elements.Surface In Room.Surfaces.Where(Function(s As Architectural.Elements.Surface) s.HeatingType <> Architectural.Elements.SurfaceHeatingType.ToUnheatedSpace)
                     iSurfacesCount += 1
 
                     orientation = orienToStr(Sf.Orientation, Application.Current.Language)

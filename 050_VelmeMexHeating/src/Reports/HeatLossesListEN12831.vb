@@ -167,7 +167,7 @@ Public Class HeatLossesListEN12831
     Private _unitV As String = ""
     Private _unitQ As String = ""
 
-    Public Sub FillContent()
+    Public Sub FillContent() Implements IDeferredProduction.FillContent
         ' The content is cleared first, so calling FillContent again rebuilds it rather than
         ' appending to it.
         Content.Clear()

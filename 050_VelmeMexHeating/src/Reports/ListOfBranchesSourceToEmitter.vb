@@ -38,7 +38,7 @@ Namespace Reports
 			_unitR = VelmeMex.Units.UnitConverter.GetUnitDescription(_project.Units.Unit_FrictionLoss, True)
 		End Sub
 
-		Public Sub FillContent()
+		Public Sub FillContent() Implements IDeferredProduction.FillContent
 			' Clearing first keeps repeated calls from duplicating the content.
 			Content.Clear()
 			InitializeHeaderFooter()

@@ -152,7 +152,7 @@ Namespace Reports
             Return GetHeaderTableForProjectReport(_doc, headerTitles, headerData)
         End Function
 
-        Public Sub InitializeHeaderFooter() Implements IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             Dim lblPage As String = SimpleLocalization.L("Page", "Σελίδα")
             Dim lblFrom As String = SimpleLocalization.L("from", "από")
 

@@ -39,7 +39,7 @@ Namespace Reports
 
 #Region "FillContent"
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements Documents.IDeferredProduction.FillContent
             ' The content is cleared first, so calling FillContent again rebuilds the section
             ' instead of appending to it.
             Content.Clear()
@@ -122,7 +122,7 @@ Namespace Reports
             ' The flow is converted to m³/h to match the KVs unit in the column header. The drop
             ' comes back in kPa and is then converted to the project's pressure-drop unit for
             ' display.
-            Dim G405 As Double = Units.UnitConverter.Convert(pr.G, _project.Units.Unit_WaterFlowRate, VelmeMex.Units.WaterFlowRate.m3h)
+            Dim G405 As Double = Units.UnitConverter.Convert(pr.G, _project.Units.Unit_WaterFlowRate, VelmeMex.Units.WaterFlowRate.m3_per_hour)
             For Each accessory As PipeAccessory In pr.BranchKVAccessories
                 Counter += 1
                 Dim DPkpa As Double = ValveKVs.FindValve_PD_kPa(accessory.Model.ValveKVs.KVs, G405)

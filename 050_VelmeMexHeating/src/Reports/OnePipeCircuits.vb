@@ -172,13 +172,13 @@ Namespace Reports
                     .AddCell(pr.Name)                                                     '   Έντυπο παράθεσης Name
                     .AddCell(pr.Model.Name)                                               '   Έντυπο παράθεσης Model
                     .AddCell(pr.Q.ToString("N0"))                                         '   Έντυπο παράθεσης Heat_Load
-                    .AddCell(Util.Val(pr, "Length", False))                                            '   Έντυπο παράθεσης Length
-                    .AddCell(Util.Val(pr, "Sigma", False))
+                    .AddCell(VelmeMex.Reports.Util.Val(pr, "Length", False))                                            '   Έντυπο παράθεσης Length
+                    .AddCell(VelmeMex.Reports.Util.Val(pr, "Sigma", False))
                     .AddCell(pr.G.ToString("N1"))                                         '   Έντυπο παράθεσης Gc
-                    .AddCell(Util.Val(pr, "V", False))                                                 '   Έντυπο παράθεσης V
+                    .AddCell(VelmeMex.Reports.Util.Val(pr, "V", False))                                                 '   Έντυπο παράθεσης V
 
-                    .AddCell(Util.Val(pr, "Valve_Turns_Balanced", False))                                            '   Έντυπο παράθεσης n για Z1
-                    .AddCell(Util.Val(pr, "Z1", False))
+                    .AddCell(VelmeMex.Reports.Util.Val(pr, "Valve_Turns_Balanced", False))                                            '   Έντυπο παράθεσης n για Z1
+                    .AddCell(VelmeMex.Reports.Util.Val(pr, "Z1", False))
                     .AddCell(pr.Z1.ToString("N1"))                                        '   Έντυπο παράθεσης Z1
 
                     .AddCell(pr.TubeR.ToString("N1"))                                     '   Έντυπο παράθεσης R

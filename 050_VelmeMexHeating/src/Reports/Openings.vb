@@ -36,7 +36,7 @@ Namespace Reports
             _Altitude = 10.0F
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first lets FillContent run again without duplicating the section.
             Content.Clear()
 

@@ -48,7 +48,7 @@ Public Class OpeningsDetails
         MyBase.InitializeHeaderFooterForProjectReport(_Doc, New VelmeMex.Documents.Image(_RS.LogoForHeader), _RS.Footer, _RS.DateToString, _Project.FullName, dic, apo)
     End Sub
 
-    Sub FillContent()
+    Sub FillContent() Implements IDeferredProduction.FillContent
         ' Clearing first lets FillContent run again without duplicating the title or the table.
         MyBase.Content.Clear()
         InitializeHeaderFooter()
@@ -71,22 +71,22 @@ Public Class OpeningsDetails
             ' N3 always prints three decimals in the current culture, for example 1.8 becomes
             ' "1.800".
             t.AddCell(Op.Uf.ToString("N3"), _Doc.GetStyle("Small"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-            t.AddCell(Util.Unit(Op, "Uf"), _Doc.GetStyle("SmallUnit"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+            t.AddCell(VelmeMex.Reports.Util.Unit(Op, "Uf"), _Doc.GetStyle("SmallUnit"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
             t.AddCell(_Strings.LocalizedString("%%R5%%"), _Doc.GetStyle("SmallLabel"), Color.Empty, -1, 1, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
             t.AddCell("Ug", _Doc.GetStyle("SmallSymbol"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-            t.AddCell(Util.Val(Op, "Ug"), _Doc.GetStyle("Small"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-            t.AddCell(Util.Unit(Op, "Ug"), _Doc.GetStyle("SmallUnit"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+            t.AddCell(VelmeMex.Reports.Util.Val(Op, "Ug"), _Doc.GetStyle("Small"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+            t.AddCell(VelmeMex.Reports.Util.Unit(Op, "Ug"), _Doc.GetStyle("SmallUnit"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
             t.AddCell(_Strings.LocalizedString("%%R6%%"), _Doc.GetStyle("SmallLabel"), Color.Empty, -1, 1, 5, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
             t.AddCell(_Strings.LocalizedString("%%R7%%"), _Doc.GetStyle("SmallLabel"), Color.Empty, -1, 1, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
             t.AddCell("ggl", _Doc.GetStyle("SmallSymbol"), Color.Empty, -1, 1, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-            t.AddCell(Util.Val(Op, "g_gl"), _Doc.GetStyle("Small"), Color.Empty, -1, 1, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+            t.AddCell(VelmeMex.Reports.Util.Val(Op, "g_gl"), _Doc.GetStyle("Small"), Color.Empty, -1, 1, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
             ' The frame widths are printed in the order top, left, bottom, right.
-            t.AddCell(_Strings.LocalizedString("%%R9%%") & " " & Util.Val(Op, "FrameTop") & " " & Util.Val(Op, "FrameLeft") & " " & Util.Val(Op, "FrameBottom") & " " & Util.Val(Op, "FrameRight") & " ", _Doc.GetStyle("SmallLabel"), Color.Empty, -1, 1, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+            t.AddCell(_Strings.LocalizedString("%%R9%%") & " " & VelmeMex.Reports.Util.Val(Op, "FrameTop") & " " & VelmeMex.Reports.Util.Val(Op, "FrameLeft") & " " & VelmeMex.Reports.Util.Val(Op, "FrameBottom") & " " & VelmeMex.Reports.Util.Val(Op, "FrameRight") & " ", _Doc.GetStyle("SmallLabel"), Color.Empty, -1, 1, 2, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
             ' The unit of FrameTop labels all four widths.
-            t.AddCell(Util.Unit(Op, "FrameTop"), _Doc.GetStyle("SmallLabel"), Color.Empty, -1, 1, 4, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
+            t.AddCell(VelmeMex.Reports.Util.Unit(Op, "FrameTop"), _Doc.GetStyle("SmallLabel"), Color.Empty, -1, 1, 4, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
         Next
         MyBase.Content.Add(t)
     End Sub

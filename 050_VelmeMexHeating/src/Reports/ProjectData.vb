@@ -88,7 +88,7 @@ Namespace Reports
 #Region "     FillContent     "
 
         '----------------------------------------------------------------------------------------------------
-        Public Sub FillContent()
+        Public Sub FillContent() Implements Documents.IDeferredProduction.FillContent
             ' Clearing first keeps repeated fills from appending a second copy of every table.
             Me.Content.Clear()
 

@@ -44,7 +44,7 @@ Namespace Reports
 
         End Sub
 
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             Me.Content.Clear()
 
             InitializeHeaderFooter()

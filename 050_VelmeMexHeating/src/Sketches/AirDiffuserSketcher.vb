@@ -26,12 +26,12 @@ Public Class AirDiffuserSketcher
     Sub New(document As VectorDraw.Professional.vdObjects.vdDocument)
         Me.document = document
     End Sub
-    Public Function GetSketch2D(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal diff As Elements.AirDiffuser, ByVal selected As Boolean, Optional sketchType As SketchType = SketchType.Normal2D) As Architectural.Sketches.Sketch
+    Public Function GetSketch2D(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal diff As Elements.AirDiffuser, ByVal selected As Boolean, Optional sketchType As SketchType = SketchType.Normal) As Architectural.Sketches.Sketch
         Dim sketch As New Architectural.Sketches.Sketch(diff)
         ' The path without a legend is taken when the legend is hidden, for ContourLine, or for
         ' Selected. The legend path needs a visible legend and Normal2D. With the legend visible,
         ' any other sketch type adds no element figures.
-        If Not (diff.IsLegendVisible AndAlso sketchType <> SketchType.ContourLine) OrElse sketchType = SketchType.Selected Then
+        If Not (diff.IsLegendVisible AndAlso sketchType <> SketchType.Pale) OrElse sketchType = SketchType.Preview Then
 
             sketch.Figures.AddRange(GetSketch2DWithoutLegend(document, diff, selected, sketchType).Figures)
             Sketcher2D.SetDrawOrder(sketch.Figures)
@@ -42,7 +42,7 @@ Public Class AirDiffuserSketcher
                 AddVDTextWithObjectName(document, diff.Name, diff.Point, diff.Angle, sketch.Figures)
             End If
 
-        ElseIf diff.IsLegendVisible AndAlso sketchType = SketchType.Normal2D Then
+        ElseIf diff.IsLegendVisible AndAlso sketchType = SketchType.Normal Then
 
             sketch.Figures.AddRange(GetSketch2DWithLegend(document, diff, selected, sketchType).Figures)
 
@@ -112,9 +112,9 @@ Public Class AirDiffuserSketcher
     ''' element's own colour is used, unless the project applies one legend colour to all objects.
     ''' </summary>
     Private Function GetProperLegendTextColor2D(selected As Boolean, sketchType As SketchType, diffuser As Elements.AirDiffuser) As Color
-        If sketchType = SketchType.ContourLine Then
+        If sketchType = SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = SketchType.Selected Then
+        ElseIf sketchType = SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)

@@ -21,12 +21,12 @@ Public Class BufferTankSketcher
         Me.document = document
     End Sub
 
-    Public Function GetSketch2D(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal bTank As BufferTank, ByVal selected As Boolean, Optional ByVal sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Architectural) As Sketch
+    Public Function GetSketch2D(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal bTank As BufferTank, ByVal selected As Boolean, Optional ByVal sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Normal) As Sketch
         Dim instanceSketch As New Sketch(bTank)
 
         ' The first branch is taken when the legend is hidden, and always for Component and
         ' ErrorCheck sketches, so those two never draw the legend even when it is visible.
-        If Not (bTank.IsLegendVisible AndAlso sketchType <> Sketcher2D.SketchType.Component) OrElse sketchType = Sketcher2D.SketchType.ErrorCheck Then
+        If Not (bTank.IsLegendVisible AndAlso sketchType <> Sketcher2D.SketchType.Pale) OrElse sketchType = Sketcher2D.SketchType.Preview Then
             instanceSketch.Figures.AddRange(GetSketch2DWithoutLegend(document, bTank, selected, sketchType).Figures)
             Sketcher2D.SetDrawOrder(instanceSketch.Figures, "012", Sketcher2D.SetDrawOrderMethod.Default)
             ' The name text stands in for the legend. With the legend visible in a Component or
@@ -34,7 +34,7 @@ Public Class BufferTankSketcher
             If bTank.IsLegendVisible = False Then
                 CommonSketches.AddVDTextWithObjectName(document, bTank.Name, bTank.Point, bTank.Angle, instanceSketch.Figures)
             End If
-        ElseIf bTank.IsLegendVisible AndAlso sketchType = Sketcher2D.SketchType.Architectural Then
+        ElseIf bTank.IsLegendVisible AndAlso sketchType = Sketcher2D.SketchType.Normal Then
             instanceSketch.Figures.AddRange(GetSketch2DWithLegend(document, bTank, selected, sketchType).Figures)
         End If
 
@@ -60,7 +60,7 @@ Public Class BufferTankSketcher
             ' they keep their own colours here. In the legend path they are recoloured along with
             ' the tank.
             instanceSketch.Figures.AddRange(p.GetSketch2D(document, 0.0175, 0.006,
-                                                          True, True, True, True, Sketcher2D.SketchType.Architectural))
+                                                          True, True, True, True, Sketcher2D.SketchType.Normal))
         Next
 
         Return instanceSketch
@@ -95,9 +95,9 @@ Public Class BufferTankSketcher
     ''' selection.
     ''' </summary>
     Private Function GetProperLegendTextColor2D(selected As Boolean, sketchType As Sketcher2D.SketchType, bTank As BufferTank) As Color
-        If sketchType = Sketcher2D.SketchType.Component Then
+        If sketchType = Sketcher2D.SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = Sketcher2D.SketchType.ErrorCheck Then
+        ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)
@@ -127,14 +127,14 @@ Public Class BufferTankSketcher
         Return figs
     End Function
     Private Function GetProperColor2D(ByVal selected As Boolean, sketchType As Sketcher2D.SketchType) As Color
-        If sketchType = Sketcher2D.SketchType.Component Then
+        If sketchType = Sketcher2D.SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = Sketcher2D.SketchType.ErrorCheck Then
+        ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)
         Else
-            If sketchType = Sketcher2D.SketchType.Architectural Then
+            If sketchType = Sketcher2D.SketchType.Normal Then
                 Return Color.Black
             Else
                 Return Color.Black

@@ -24,13 +24,13 @@ Public Class HeatEmitterSketcher
         Me.document = document
     End Sub
 
-    Public Function GetSketch2D(ByVal document As vdDocument, ByVal hEmit As HeatEmitter, ByVal selected As Boolean, ByVal Optional sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Regular) As Sketch
+    Public Function GetSketch2D(ByVal document As vdDocument, ByVal hEmit As HeatEmitter, ByVal selected As Boolean, ByVal Optional sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Normal) As Sketch
         Dim mySketch As Sketch = New Sketch(hEmit)
         ' Shadow and Fancy sketches, and elements with a hidden legend, take the plain branch. A
         ' visible legend is drawn only for Regular sketches.
         If (Not (hEmit.IsLegendVisible AndAlso
-                (Not sketchType = Sketcher2D.SketchType.Shadow))) OrElse
-                sketchType = Sketcher2D.SketchType.Fancy Then
+                (Not sketchType = Sketcher2D.SketchType.Pale))) OrElse
+                sketchType = Sketcher2D.SketchType.Preview Then
 
             Dim withoutLegendSketch As Sketch = Me.GetSketch2DWithoutLegend(document, hEmit, selected, sketchType)
             mySketch.Figures.AddRange(withoutLegendSketch.Figures)
@@ -117,16 +117,16 @@ Public Class HeatEmitterSketcher
         ' are added after the transform, so they must already be in world coordinates.
         mySketch.TransformBy(hEmit.GetMatrix(True))
         For Each port As ConnectionPort In hEmit.GetConnectionPorts()
-            mySketch.Figures.AddRange(port.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Regular))
+            mySketch.Figures.AddRange(port.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Normal))
         Next
         ' Ducted units also draw their inlet and outlet spigots, at the same sizes as the ports.
         If isDuctedFCU Then
             Dim fcu As FanCoilUnit = CType(hEmit, FanCoilUnit)
             fcu.ConnectionInletSpigots.ForEach(Sub(port)
-                                                   mySketch.Figures.AddRange(port.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Regular))
+                                                   mySketch.Figures.AddRange(port.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Normal))
                                                End Sub)
             fcu.ConnectionOutletSpigots.ForEach(Sub(port)
-                                                    mySketch.Figures.AddRange(port.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Regular))
+                                                    mySketch.Figures.AddRange(port.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Normal))
                                                 End Sub)
         End If
 
@@ -173,9 +173,9 @@ Public Class HeatEmitterSketcher
     Private Function GetProperLegendTextColor2D(ByVal selected As Boolean, ByVal sketchType As Sketcher2D.SketchType, ByVal hEmit As HeatEmitter) As Color
 
         ' Priority is Shadow, then Fancy, then selection, then the element's own colour.
-        If sketchType = Sketcher2D.SketchType.Shadow Then
+        If sketchType = Sketcher2D.SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = Sketcher2D.SketchType.Fancy Then
+        ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)

@@ -34,7 +34,7 @@ Namespace Sketches
             ' clash checking winning even when the legend is visible. A visible legend is drawn
             ' only for Normal. Any other sketch type with a visible legend adds no element
             ' figures, only the debug boxes.
-            If Not (hGen.IsLegendVisible AndAlso sketchType <> SketchType.NoLegend) OrElse sketchType = SketchType.ClashChecking Then
+            If Not (hGen.IsLegendVisible AndAlso sketchType <> SketchType.Pale) OrElse sketchType = SketchType.Preview Then
                 sketch2D.Figures.AddRange(GetSketch2DWithoutLegend(document, hGen, selected, sketchType).Figures)
                 ' The draw order is set before the name texts are added, so it covers only the
                 ' element figures.
@@ -73,7 +73,7 @@ Namespace Sketches
             ' are added after this call, so it does not move them.
             sketch2D.TransformBy(hGen.ElementMatrix(True))
             ' Clash checking gets only the model outline, with no indoor unit or ports.
-            If sketchType <> SketchType.ClashChecking Then
+            If sketchType <> SketchType.Preview Then
                 '
                 ' Indoor unit in case of split heat pump.
                 '
@@ -140,9 +140,9 @@ Namespace Sketches
         Private Function GetProperLegendTextColor2D(ByVal selected As Boolean, ByVal sketchType As SketchType, ByVal hGen As HeatGenerator) As System.Drawing.Color
             ' The checks run in order, so NoLegend wins over ClashChecking, which wins over
             ' selection.
-            If sketchType = SketchType.NoLegend Then
+            If sketchType = SketchType.Pale Then
                 Return System.Drawing.Color.LightGray
-            ElseIf sketchType = SketchType.ClashChecking Then
+            ElseIf sketchType = SketchType.Preview Then
                 Return System.Drawing.Color.Red
             ElseIf selected Then
                 ' The three-argument FromArgb gives an opaque green, the same selection colour

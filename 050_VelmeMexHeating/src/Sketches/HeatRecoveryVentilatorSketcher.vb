@@ -18,12 +18,12 @@ Public Class HeatRecoveryVentilatorSketcher
     Sub New(document As VectorDraw.Professional.vdObjects.vdDocument)
         Me.document = document
     End Sub
-    Public Function GetSketch2D(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal HRV As Elements.HeatRecoveryVentilator, ByVal selected As Boolean, Optional sketchType As SketchType = SketchType.Normal2D) As Architectural.Sketches.Sketch
+    Public Function GetSketch2D(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal HRV As Elements.HeatRecoveryVentilator, ByVal selected As Boolean, Optional sketchType As SketchType = SketchType.Normal) As Architectural.Sketches.Sketch
         Dim sketch As New Architectural.Sketches.Sketch(HRV)
         ' The path without a legend is taken when the legend is hidden, for ContourLine, or for
         ' Selected. The legend path needs a visible legend and Normal2D. With the legend visible,
         ' any other sketch type adds no element figures.
-        If Not (HRV.IsLegendVisible AndAlso sketchType <> SketchType.ContourLine) OrElse sketchType = SketchType.Selected Then
+        If Not (HRV.IsLegendVisible AndAlso sketchType <> SketchType.Pale) OrElse sketchType = SketchType.Preview Then
 
             sketch.Figures.AddRange(GetSketch2DWithoutLegend(document, HRV, selected, sketchType).Figures)
             Sketcher2D.SetDrawOrder(sketch.Figures)
@@ -34,7 +34,7 @@ Public Class HeatRecoveryVentilatorSketcher
                 AddVDTextWithObjectName(document, HRV.Name, HRV.Point, HRV.Angle, sketch.Figures)
             End If
 
-        ElseIf HRV.IsLegendVisible AndAlso sketchType = SketchType.Normal2D Then
+        ElseIf HRV.IsLegendVisible AndAlso sketchType = SketchType.Normal Then
 
             sketch.Figures.AddRange(GetSketch2DWithLegend(document, HRV, selected, sketchType).Figures)
 
@@ -95,9 +95,9 @@ Public Class HeatRecoveryVentilatorSketcher
     ''' element's own colour is used, unless the project applies one legend colour to all objects.
     ''' </summary>
     Private Function GetProperLegendTextColor2D(selected As Boolean, sketchType As SketchType, HRV As Elements.HeatRecoveryVentilator) As Color
-        If sketchType = SketchType.ContourLine Then
+        If sketchType = SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = SketchType.Selected Then
+        ElseIf sketchType = SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)

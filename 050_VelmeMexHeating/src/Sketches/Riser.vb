@@ -63,12 +63,12 @@ Namespace Sketches
                                         {_Strings.LocalizedString("Weight"), "", "", uom_weight}}
             Dim pMin As gPoint = New gPoint(0, 0)
 
-            Dim TableRadiatorsList As vdBlock = GetTableBlock(document.vdDoc, _Strings.LocalizedString("RadiatorsList"), Headers, ColsWidth, ColsMinWidth)
+            Dim TableRadiatorsList As vdBlock = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("RadiatorsList"), Headers, ColsWidth, ColsMinWidth)
             ' The header block takes its own name, apart from the outer "TableRadiatorsList"
             ' block.
             TableRadiatorsList.Name = "TableRadiatorsList_header"
 
-            Dim InsTableRadiatorsList As vdInsert = AddInsertIntoBlock(document.vdDoc, TableRadiatorsList, bl, pMin)
+            Dim InsTableRadiatorsList As vdInsert = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, TableRadiatorsList, bl, pMin)
             ' Tables are stacked downwards in block coordinates from (0,0). Each new table starts
             ' at the lower-left corner of the one above it.
             pMin = InsTableRadiatorsList.BoundingBox.Min
@@ -123,12 +123,12 @@ Namespace Sketches
                         i = i + 1
                     Next
 
-                    Dim TableRadiatorsList_1 As vdBlock = GetTableBlock(document.vdDoc, Fl.Name, PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
+                    Dim TableRadiatorsList_1 As vdBlock = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, Fl.Name, PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
                     ' Each floor table block is named after the floor's guid, so every floor gets
                     ' its own block name.
                     TableRadiatorsList_1.Name = Fl.guid.ToString
 
-                    Dim InsTableRadiatorsList_1 As vdInsert = AddInsertIntoBlock(document.vdDoc, TableRadiatorsList_1, bl, pMin)
+                    Dim InsTableRadiatorsList_1 As vdInsert = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, TableRadiatorsList_1, bl, pMin)
                     ' The next floor table starts 5 units below the left bottom corner of this
                     ' one.
                     pMin.x = InsTableRadiatorsList_1.BoundingBox.Left
@@ -430,9 +430,9 @@ Namespace Sketches
             ' Each section is added only when it has routes, so an empty category leaves no header
             ' in the block.
             If lstPR.Count > 0 Then
-                table = GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeBranches"), Headers, ColsWidth, ColsMinWidth)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeBranches"), Headers, ColsWidth, ColsMinWidth)
                 table.Name = "TablePipeRoutesList_header1"
-                insTable = AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
+                insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min
 
                 Dim iRow As Integer = 0
@@ -462,9 +462,9 @@ Namespace Sketches
                 Next
 
 
-                table = GetTableBlock(document.vdDoc, "", PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, "", PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
                 table.Name = "TablePipeRoutesList_Contents1"
-                insTable = AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
+                insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min
                 ' A 5 unit gap is left below each section before the next header.
                 pMin.y -= 5
@@ -475,9 +475,9 @@ Namespace Sketches
 
             Dim lstLoopPR As Generic.List(Of Heating.Elements.PipeRoute) = GetProjectLoopPipeRoutes()
             If lstLoopPR.Count > 0 Then
-                table = GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeLoops"), Headers, ColsWidth, ColsMinWidth)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeLoops"), Headers, ColsWidth, ColsMinWidth)
                 table.Name = "TablePipeRoutesList_header2"
-                insTable = AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
+                insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min
 
                 Dim iRow As Integer = 0
@@ -503,9 +503,9 @@ Namespace Sketches
                     iRow += 1
                 Next
 
-                table = GetTableBlock(document.vdDoc, "", PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, "", PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
                 table.Name = "TablePipeRoutesList_Contents2"
-                insTable = AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
+                insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min
                 pMin.y -= 5
             End If
@@ -513,9 +513,9 @@ Namespace Sketches
             '******   GET UFH PIPEROUTES
             Dim lstUFHPR As Generic.List(Of Heating.Elements.PipeRoute) = GetProjectUFHPipeRoutes()
             If lstUFHPR.Count > 0 Then
-                table = GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfUnderFloorCircuits"), Headers, ColsWidth, ColsMinWidth)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfUnderFloorCircuits"), Headers, ColsWidth, ColsMinWidth)
                 table.Name = "TablePipeRoutesList_header3"
-                insTable = AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
+                insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min
 
                 Dim iRow As Integer = 0
@@ -543,9 +543,9 @@ Namespace Sketches
                     iRow += 1
                 Next
 
-                table = GetTableBlock(document.vdDoc, "", PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, "", PIPE_CONTENTS, ColsWidth, ColsMinWidth, 4, 2)
                 table.Name = "TablePipeRoutesList_Contents3"
-                insTable = AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
+                insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
 
             End If
 

@@ -51,7 +51,7 @@ Namespace Sketches
 		''' Get sketcher's main Group
 		''' </summary>
 		Friend Function GetSketch2d(ByVal l As Architectural.Elements.Element, ByVal Selected As Boolean,
-									Optional ByVal SketchType As VelmeMex.Architectural.Sketches.Sketcher2D.SketchType = Architectural.Sketches.Sketcher2D.SketchType.Show) _
+									Optional ByVal SketchType As VelmeMex.Architectural.Sketches.Sketcher2D.SketchType = Architectural.Sketches.Sketcher2D.SketchType.Normal) _
 			As VelmeMex.Architectural.Sketches.Sketch
 			' Any element that is not a Legend gives Nothing, not an empty sketch.
 			Dim legend As Architectural.Elements.Legend = TryCast(l, Architectural.Elements.Legend)

@@ -16,14 +16,14 @@ Public Class UnderFloorSketcher
     End Sub
 
     Public Function GetSketch2D(document As VDrawObjs.vdDocument, ufh As UnderfloorCircuit, selected As Boolean,
-                                Optional sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Print) As Sketch
+                                Optional sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Normal) As Sketch
         Dim ufhSketch As New Sketch(ufh)
 
         ' Without-legend for Edit, Layout or a hidden legend; with-legend only for a visible
         ' legend in Print. Any other sketch type with a visible legend adds no figures.
-        If Not (ufh.IsLegendVisible AndAlso sketchType <> Sketcher2D.SketchType.Layout) OrElse sketchType = Sketcher2D.SketchType.Edit Then
+        If Not (ufh.IsLegendVisible AndAlso sketchType <> Sketcher2D.SketchType.Pale) OrElse sketchType = Sketcher2D.SketchType.Preview Then
             Call ufhSketch.Figures.AddRange(GetSketch2DWithoutLegend(document, ufh, selected, sketchType).Figures)
-        ElseIf ufh.IsLegendVisible AndAlso sketchType = Sketcher2D.SketchType.Print Then
+        ElseIf ufh.IsLegendVisible AndAlso sketchType = Sketcher2D.SketchType.Normal Then
             Call ufhSketch.Figures.AddRange(GetSketch2DWithLegend(document, ufh, selected, sketchType).Figures)
         End If
 
@@ -143,9 +143,9 @@ Public Class UnderFloorSketcher
     ''' black.
     ''' </summary>
     Private Function GetProperLegendTextColor2D(selected As Boolean, sketchType As Sketcher2D.SketchType, ufh As UnderfloorCircuit) As Color
-        If sketchType = Sketcher2D.SketchType.Layout Then
+        If sketchType = Sketcher2D.SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = Sketcher2D.SketchType.Edit Then
+        ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)
@@ -165,9 +165,9 @@ Public Class UnderFloorSketcher
     ''' </summary>
     Private Function GetProperPerimeterColor2D(selected As Boolean, sketchType As Sketcher2D.SketchType,
                                                ufh As UnderfloorCircuit) As Color
-        If sketchType = Sketcher2D.SketchType.Layout Then
+        If sketchType = Sketcher2D.SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = Sketcher2D.SketchType.Edit Then
+        ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)
@@ -180,9 +180,9 @@ Public Class UnderFloorSketcher
 
     Private Function GetProperSupplyColor2D(selected As Boolean, sketchType As Sketcher2D.SketchType,
                                             ufh As UnderfloorCircuit) As Color
-        If sketchType = Sketcher2D.SketchType.Layout Then
+        If sketchType = Sketcher2D.SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = Sketcher2D.SketchType.Edit Then
+        ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)
@@ -195,9 +195,9 @@ Public Class UnderFloorSketcher
 
     Private Function GetProperReturnColor2D(selected As Boolean, sketchType As Sketcher2D.SketchType,
                                             ufh As UnderfloorCircuit) As Color
-        If sketchType = Sketcher2D.SketchType.Layout Then
+        If sketchType = Sketcher2D.SketchType.Pale Then
             Return Color.LightGray
-        ElseIf sketchType = Sketcher2D.SketchType.Edit Then
+        ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red
         ElseIf selected Then
             Return Color.FromArgb(0, 255, 0)

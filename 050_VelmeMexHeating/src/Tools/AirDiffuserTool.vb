@@ -606,7 +606,7 @@ Public Class AirDiffuserTool
 
     Private ReadOnly Property ViewAction As Boolean
         Get
-            Return Util.IsInViewAction(document)
+            Return Architectural.Tools.Util.IsInViewAction(document)
         End Get
     End Property
 
@@ -656,7 +656,7 @@ Public Class AirDiffuserTool
     Private ReadOnly _DiffuserInstallation As DiffuserInstallation = DiffuserInstallation.UnDefined
 
     Private Shared Function GetAnchorPoints(ByVal Floor As VelmeMex.Architectural.Elements.Floor,
-                                       Optional ByVal Flat As Flat = Nothing) As List(Of aPoint)
+                                       Optional ByVal Flat As Architectural.Elements.Flat = Nothing) As List(Of aPoint)
         Dim res = New List(Of aPoint)
 
         Return res
@@ -673,7 +673,7 @@ Public Class AirDiffuserTool
 
         _AirDiffuserPreview.Angle = Angle()
         figs.AddRange(_AirDiffuserPreview.GetSketch(document, False,
-                                Architectural.Sketches.Sketcher2D.SketchType.BoundingBox, Nothing).Figures)
+                                Architectural.Sketches.Sketcher2D.SketchType.Preview, Nothing).Figures)
         Return figs
     End Function
 
@@ -776,7 +776,7 @@ Public Class AirDiffuserTool
                 DocumentExtensions.SetCursor(vd, CursorType.crossAdd)
 
             End If
-            Dim AirDiffuserFigures = airDiffuser.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.BoundingBox, Nothing).Figures
+            Dim AirDiffuserFigures = airDiffuser.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Preview, Nothing).Figures
             ' The sketch is generated at the diffuser's current position, so its figures are
             ' shifted by the net displacement. Translating by minus the old point and then by the
             ' new point moves (2,3) to (5,3) as a +3 shift in X.

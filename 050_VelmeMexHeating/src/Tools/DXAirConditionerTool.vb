@@ -190,7 +190,7 @@ Namespace Tools
 			Toolset.UpdateToolState(toolkey, e)
 			Select Case toolkey.ToLowerInvariant
 				Case "comboflats"
-					ActiveProject.Building.ActiveFlat = CType(CType(e, ComboboxChangedEventArgs).SelectedItem, Flat)
+					ActiveProject.Building.ActiveFlat = CType(CType(e, ComboboxChangedEventArgs).SelectedItem, Architectural.Elements.Flat)
 				Case Else
 					Return
 			End Select
@@ -731,10 +731,10 @@ Namespace Tools
 					' but the matrix step still runs.
 					If DownPoint.Tag.ToLowerInvariant = "indoor" Then
 					Else
-						figures.AddRange(dxAC.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Plan).Figures)
+						figures.AddRange(dxAC.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Preview).Figures)
 					End If
 				Else
-					figures.AddRange(Element.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Plan).Figures)
+					figures.AddRange(Element.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Preview).Figures)
 				End If
 				Dim newCenter As Geometry.Point = newPoint.GetDisplaced(DownPoint, CurrentPoint)
 
@@ -820,17 +820,17 @@ Namespace Tools
 						_DXAirConditionerSplitSystemPreview.Point = point1
 						_DXAirConditionerSplitSystemPreview.Angle = Angle.RToD(newAngleInRads)
 						_DXAirConditionerSplitSystemPreview.UpdateGeometry()
-						Figures.AddRange(_DXAirConditionerSplitSystemPreview.GetSketch(document, False, Sketcher2D.SketchType.Plan).Figures)
+						Figures.AddRange(_DXAirConditionerSplitSystemPreview.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 					Case AirConditionerType.DXOutDoorUnit
 						_DXAirConditionerOutDoorUnitPreview.Point = point1
 						_DXAirConditionerOutDoorUnitPreview.Angle = Angle.RToD(newAngleInRads)
 						_DXAirConditionerOutDoorUnitPreview.UpdateGeometry()
-						Figures.AddRange(_DXAirConditionerOutDoorUnitPreview.GetSketch(document, False, Sketcher2D.SketchType.Plan).Figures)
+						Figures.AddRange(_DXAirConditionerOutDoorUnitPreview.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 					Case AirConditionerType.DXIndoorUnit
 						_DXAirConditionerInDoorUnitPreview.Point = point1
 						_DXAirConditionerInDoorUnitPreview.Angle = Angle.RToD(newAngleInRads)
 						_DXAirConditionerInDoorUnitPreview.UpdateGeometry()
-						Figures.AddRange(_DXAirConditionerInDoorUnitPreview.GetSketch(document, False, Sketcher2D.SketchType.Plan).Figures)
+						Figures.AddRange(_DXAirConditionerInDoorUnitPreview.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 				End Select
 			Else
 				If Type = AirConditionerType.DXSplitSystem Then
@@ -838,7 +838,7 @@ Namespace Tools
 					_DXAirConditionerSplitSystemPreview.IndoorPoint = point1
 					_DXAirConditionerSplitSystemPreview.Angle = Angle.RToD(newAngleInRads)
 					_DXAirConditionerSplitSystemPreview.UpdateGeometry()
-					Figures.AddRange(_DXAirConditionerSplitSystemPreview.GetSketchIndoorUnit(document, False, Sketcher2D.SketchType.Plan).Figures)
+					Figures.AddRange(_DXAirConditionerSplitSystemPreview.GetSketchIndoorUnit(document, False, Sketcher2D.SketchType.Preview).Figures)
 				End If
 			End If
 			Return Figures

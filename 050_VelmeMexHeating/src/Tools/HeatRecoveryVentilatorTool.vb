@@ -540,7 +540,7 @@ Public Class HeatRecoveryVentilatorTool
 #End Region
 
 #Region "ActionDraw Procedure"
-    Private Shared Function GetAnchorPoints(Floor As Floor, Optional Flat As Flat = Nothing) As List(Of aPoint)
+    Private Shared Function GetAnchorPoints(Floor As Floor, Optional Flat As Architectural.Elements.Flat = Nothing) As List(Of aPoint)
         Dim points As New List(Of aPoint)
 
         Return points
@@ -554,7 +554,7 @@ Public Class HeatRecoveryVentilatorTool
         DummyElement.Point = point
         DummyElement.Angle = Angle
 
-        figures.AddRange(DummyElement.GetSketch(document, False, Sketcher2D.SketchType.Draw_preview).Figures)
+        figures.AddRange(DummyElement.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 
         Return figures
 

@@ -1,6 +1,5 @@
 Imports VelmeMex.Architectural
 Imports VelmeMex.Architectural.UndoCommands
-Imports VelmeMex.Architectural.Tools.IEditingTools
 Imports System.Data
 Imports System.Windows.Forms
 Imports VelmeMex.Undo

@@ -561,7 +561,7 @@ Namespace Tools
 		End Function
 
 		Public Function GetSketch(ByVal d As vd.vdDocument, _
-		                          ByVal l As VelmeMex.Architectural.Elements.Element, ByVal Selected As Boolean, ByVal forFloor As VelmeMex.Architectural.Elements.Floor, Optional ByVal SketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.DefaultPrint) As VelmeMex.Architectural.Sketches.Sketch _
+		                          ByVal l As VelmeMex.Architectural.Elements.Element, ByVal Selected As Boolean, ByVal forFloor As VelmeMex.Architectural.Elements.Floor, Optional ByVal SketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Normal) As VelmeMex.Architectural.Sketches.Sketch _
 		    Implements IEditingTools.GetSketch
 			' Pipes get a 2D sketch from PipeSketcher, using the project units and pipe settings.
 			' Fittings fall through and return Nothing. Legends and stamps get an empty Sketch

@@ -230,7 +230,7 @@ Namespace Tools
         ''' <summary>
         ''' A room with no project counterpart gets no legend lines.
         ''' </summary>
-        Public Function GetRoomLegendTexts(room As Room) As List(Of String) Implements IEditingTools.GetRoomLegendTexts
+        Public Function GetRoomLegendTexts(room As Architectural.Elements.Room) As List(Of String) Implements IEditingTools.GetRoomLegendTexts
             Dim ProjectRoom As Heating.Models.Room = _project.GetRoom(room)
             If ProjectRoom Is Nothing Then Return New List(Of String)
             Dim RoomTexts As New List(Of String)

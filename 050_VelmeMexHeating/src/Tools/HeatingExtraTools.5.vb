@@ -31,7 +31,7 @@ Namespace Tools
 		''' <summary>
 		''' Sets up the project tag settings form
 		''' </summary>
-		Public Sub ShowProjectObjectsLegendSettings() Implements IEditingTools.ShowProjectObjectsLegendSettings
+		Public Sub ShowProjectObjectsLegendSettings()
 
 			'---Show the window
 			Dim f As New frmProjectObjectsLegendSettings(Project, AddressOf ResketchObjectsAfterProjectLegendSettings)
@@ -46,7 +46,7 @@ Namespace Tools
 		''' <summary>
 		''' Sets up the calculate project form
 		''' </summary>
-		Public Sub ShowCalculateProject() Implements IEditingTools.ShowCalculateProject
+		Public Sub ShowCalculateProject()
 
 			'---Show the window
 			Dim f As New frmCalculateAndCheckProject(Project, AddressOf ResketchElementsAfterCalculation)
@@ -59,7 +59,7 @@ Namespace Tools
 		''' <summary>
 		''' Re-sketches the pipes in the project
 		''' </summary>
-		Public Sub ResketchPipesAfterProjectTagSettings() Implements IEditingTools.ResketchPipesAfterProjectTagSettings
+		Public Sub ResketchPipesAfterProjectTagSettings()
 			' ToList takes a snapshot, so handlers get a fixed list even if Building.Elements
 			' changes while they resketch.
 			RaiseEvent ResketchElements(GetPipesToResketchAfterProjectTagSettings.ToList)
@@ -76,7 +76,7 @@ Namespace Tools
 		''' <summary>
 		''' Re-sketches the hydroobject in the project
 		''' </summary>
-		Public Sub ResketchObjectsAfterProjectLegendSettings() Implements IEditingTools.ResketchObjectsAfterProjectLegendSettings
+		Public Sub ResketchObjectsAfterProjectLegendSettings()
 			' Connection pipes and manifolds are not part of this set.
 			RaiseEvent ResketchElements(GetObjectsToResketchAfterProjectLegendSettings.ToList)
 		End Sub
@@ -101,7 +101,7 @@ Namespace Tools
 		''' <summary>
 		''' Re-sketches everything in the project. After calculations.
 		''' </summary>
-		Public Sub ResketchElementsAfterCalculation() Implements IEditingTools.ResketchElementsAfterCalculation
+		Public Sub ResketchElementsAfterCalculation()
 
 			RaiseEvent ResketchElements(GetElementsToResketchAfterCalculation.ToList)
 

@@ -117,7 +117,7 @@ Namespace Tools
         ''' Every read builds a new list with new RibbonGroup objects and looks up the images again,
         ''' so two reads never return the same instances.
         ''' </summary>
-        Public ReadOnly Property ExtraEditor2DTools As List(Of RibbonGroup) Implements IEditingTools.EditorTools
+        Public ReadOnly Property ExtraEditor2DTools As List(Of RibbonGroup) Implements IEditingTools.ExtraEditor2DTools
             Get
                 'Αυτό δουλεύει ανάποδα βασικά. Έιναι η σειρά από δεξιά προς τα αριστερά και πάνω προς τα κάτω
                 Return {GetHeatGeneratorsGroup(), GetPipingGroup(), GetBoilerRoomGroup(), GetHeatEmittersGroup(), GetDXAirConditionersGroup(), GetUFHDryGroup(), GetDuctedFanCoilUnitsGroup(), GetDuctDesignerGroup(), GetVariousGroup()}.ToList
@@ -220,12 +220,12 @@ Namespace Tools
             End Get
         End Property
 
-        Private WithEvents _ProjectTree As TreeView
-        Public Property ProjectTree As TreeView Implements IEditingTools.ProjectTree
+        Private WithEvents _ProjectTree As System.Windows.Forms.TreeView
+        Public Property ProjectTree As System.Windows.Forms.TreeView Implements IEditingTools.ProjectTree
             Get
                 Return _ProjectTree
             End Get
-            Set(value As TreeView)
+            Set(value As System.Windows.Forms.TreeView)
                 ' The handler is removed from the previous tree first, so a tree that is swapped
                 ' out no longer raises ProjectTree_AfterLabelEdit here.
                 If _ProjectTree IsNot Nothing Then

@@ -20,7 +20,7 @@ Public Class frmRadiatorSelectPercent
         ' Strings resource name is "Heating\frmRadiatorSelectPercent_" followed by the current
         ' language.
         _Strings = New LocalizedStrings(Me.Name.Insert(0, "Heating\") & "_" & Application.Current.Language)
-        Util.Localize(Me, _Strings, False)
+        Localization.WindowsForms.Util.Localize(Me, _Strings, False)
         Fonts.SetFont(Me, True)
 
         Me.SelectedPercent = RadiatorPercent

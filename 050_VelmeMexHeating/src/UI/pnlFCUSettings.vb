@@ -120,8 +120,8 @@ Public Class pnlFCUSettings
 
     Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
-    Private Event DeleteRibbonGroup(Sender As Object, e As RibbonGroupEventArgs) Implements IHasToolSet.DeleteRibbonGroupTools
-    Public Event FocusRibbonTab(Sender As Object, e As HasObjectEventArgs) Implements IHasToolSet.FocusRibbonTab
+    Private Event DeleteRibbonGroup As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
 
     Private Sub XControls_ControlChangedData(sender As XControl, cmd As Command) Handles XControls.ControlChangedData
         ' Reports the control's command first, then refreshes so the colour buttons and the ducted

@@ -26,7 +26,7 @@ Public Class pnlFloorHeatingSettings
     Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
     Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
-    Private Event DeleteRibbonGroup(ByVal cmdname As String, ByVal groupname As String) Implements IHasToolSet.DeleteRibbonGroupTools
+    Private Event DeleteRibbonGroup As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
     Public Event FocusRibbonTab(ByVal Tabname As String) Implements IHasToolSet.FocusRibbonTab
     Private _HelpTopic As String = "project/parameters/floor-heating-settings"
 
@@ -154,7 +154,7 @@ Public Class pnlFloorHeatingSettings
         End Get
     End Property
 
-    Public Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As Toolsets.ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ByVal ToolKey As String, ByVal e As Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ' Needs ToolSet to have been read first so _toolset exists.
         _toolset.UpdateToolState(ToolKey, e)
     End Sub

@@ -96,7 +96,7 @@ Namespace Installations.Reports
             ' The width arrays for this table and the ones below each add up to 100.
             Dim tbl As New Documents.Table(Doc.Sections(0).PageNetWidth, New Single() {100})
 
-            Dim ImgPath As String = Utils.LocateImageFile("pictures\electrical\DEDDHE_logo.jpg")
+            Dim ImgPath As String = VelmeMex.Imaging.Utils.LocateImageFile("pictures\electrical\DEDDHE_logo.jpg")
 
             tbl.AddCell(New Documents.Table.Cell(New Documents.Image(ImgPath, 4, True, Style.HorizontalAlignments.Center)))
             ' Borders are cleared on every layout table, so only text and the logo show.

@@ -488,7 +488,7 @@ Public Class pnlInstallationsGeneral
                                                            ' Every category needs both keys.
                                                            ' SetNodeAppearanceAsDefault turns an image key such
                                                            ' as "Transformer" into "DefTransformer".
-                                                           .Images.Add("Def" & c.ToString, Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.UpperLeft))
+                                                           .Images.Add("Def" & c.ToString, VelmeMex.Imaging.Utils.MergeImage(Manager.Instance.ImageName(c), "Overlays\check_small.png", VelmeMex.Imaging.Utils.OverlayPosition.UpperLeft))
                                                        End Sub)
 
         End With

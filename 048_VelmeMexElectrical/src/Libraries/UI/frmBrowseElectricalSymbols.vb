@@ -47,7 +47,7 @@ Public Class frmBrowseElectricalSymbols
         _Controls = New XControlList(Me, "electrical\" & Name, False)
         _Controls.Localize(VelmeMex.Applications.Application.Current.Language)
         Fonts.SetFont(Me, True)
-        Treeview.SetTreeViewTheme(MyTree)
+        VelmeMex.WindowsForms.Treeview.SetTreeViewTheme(MyTree)
         _libSymbols = Symbols.SharedLib
         _libUserSymbols = New Symbols(9999)
         ' Runs before the grid is bound, because InitializeRow only draws an image for favorites
@@ -90,7 +90,7 @@ Public Class frmBrowseElectricalSymbols
         If Node Is Nothing Then
             MyTree.BeginUpdate()
             MyTree.Nodes.Clear()
-            MyTree.ImageList = Treeview.GetImageList(
+            MyTree.ImageList = VelmeMex.WindowsForms.Treeview.GetImageList(
                 New String() {"Common\folder_16.png", "Common\symbol.png"})
             For Each Category As VelmeMex.Models.CategoryMultilingual In _libSymbols.SymbolCategories
                 If Category.ID = _CategoryID Then

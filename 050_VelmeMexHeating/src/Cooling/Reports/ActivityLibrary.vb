@@ -29,7 +29,7 @@ Namespace Cooling.Reports
         ''' <summary>
         ''' Represents settings for the report.
         ''' </summary>
-        Private _RS As Settings
+        Private _RS As VelmeMex.Reports.Settings
         ''' <summary>
         ''' Represents the Cooling project on which the report is based on.
         ''' </summary>
@@ -56,7 +56,7 @@ Namespace Cooling.Reports
 
             ' Settings must be loaded before FillContent, because the header and footer read the
             ' logo, footer and date from _RS.
-            _RS = Settings.Load
+            _RS = VelmeMex.Reports.Settings.Load
 
             FillContent()
         End Sub

@@ -36,7 +36,7 @@ Public Class ExternalLoads
 
     InitializeHeaderFooter()
 
-    For Each f As Flat In _project.Flats
+    For Each f As Heating.Elements.Flat In _project.Flats
       Content.Add(New Paragraph(f.Name, _doc.Heading1))
       ' Each room gets its own heading and table. A room with no listed surfaces still gets a
       ' table with just the header row.

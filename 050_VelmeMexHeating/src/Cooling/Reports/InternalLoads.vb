@@ -16,7 +16,7 @@ Namespace Cooling.Reports
         Inherits Documents.Section
         Private _strings As LocalizedStrings
         Private _doc As Documents.Document
-        Private _RS As Reports.Settings
+        Private _RS As VelmeMex.Reports.Settings
         Private _buildingPeople As Double = 0
         Private _buildingLights As Double = 0
         Private _buildingMiscSensible As Double = 0
@@ -36,7 +36,7 @@ Namespace Cooling.Reports
             MyBase.Title = _strings.LocalizedString("Title")
             _doc = document
             _project = project
-            _RS = Reports.Settings.Load()
+            _RS = VelmeMex.Reports.Settings.Load()
 
             _unitP = Units.UnitConverter.GetUnitDescription(_project.Units.Unit_Power, True)
             _unitQ = Units.UnitConverter.GetUnitDescription(_project.Units.Unit_AirFlowRate, True)

@@ -15,7 +15,7 @@ Public Class PeopleHeatGainsAndCoolingLoads
     Private _strings As Localization.LocalizedStrings
     Private _doc As Document
     Private _vdDoc As VectorDraw.Professional.vdObjects.vdDocument
-    Private _RS As Reports.Settings
+    Private _RS As VelmeMex.Reports.Settings
     Private _project As HeatingProject
     Private _roomPeople As RoomPeople
     Private _tableRows As VelmeMex.DataTypes.TList(Of HeatGainAnalysisTableRow)
@@ -39,7 +39,7 @@ Public Class PeopleHeatGainsAndCoolingLoads
         Me._roomPeople = people
         Me._tableRows = TableRows
         Me._vdDoc = tmpDoc
-        Me._RS = Reports.Settings.Load
+        Me._RS = VelmeMex.Reports.Settings.Load
         Me._unitP = Units.UnitConverter.GetUnitDescription(Me._project.Units.Unit_Power)
         Me._unitPa = String.Format("[{0}/m²]", Units.UnitConverter.GetUnitDescription(Me._project.Units.Unit_Power, False))
         ' This must stay last: FillContent reads the document, project, people, rows, settings and

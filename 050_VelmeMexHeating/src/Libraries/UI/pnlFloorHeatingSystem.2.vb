@@ -11,7 +11,6 @@ Partial Class pnlFloorHeatingSystem
     ''' <summary>
     ''' Listeners use this event to record edits made in this panel for undo.
     ''' </summary>
-    Public Event DataChanged As VelmeMex.Undo.IDataChanger.DataChangedEventHandler Implements VelmeMex.Undo.IDataChanger.DataChanged
 
 #End Region
 
@@ -23,12 +22,11 @@ Partial Class pnlFloorHeatingSystem
 
     ''' <summary>
     ''' Forwards to _Toolset without a check, so the call throws NullReferenceException while that
-    ''' field is Nothing. Unlike the events around it, this method implements no interface member.
+    ''' field is Nothing.
     ''' </summary>
-    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
     End Sub
-    Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements VelmeMex.WindowsForms.Toolsets.IHasToolSet.UpdateVisualisedToolset
 
 #End Region
 

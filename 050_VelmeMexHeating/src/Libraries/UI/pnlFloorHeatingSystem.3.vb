@@ -21,7 +21,7 @@ Namespace Libraries.UI
             End Get
         End Property
 
-        Public ReadOnly Property ResxFiles As List(Of String)
+        Public ReadOnly Property ResxFiles As List(Of String) Implements WindowsForms.ILocalizable.ResxFiles
             Get
                 Return Localization.ResourceFiles.GetResxFiles(Name)
             End Get
@@ -339,7 +339,7 @@ Namespace Libraries.UI
             End If
         End Sub
 
-        Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys)
+        Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements WindowsForms.IReceivesActions.ProcessKeyStroke
 
         End Sub
 
@@ -384,7 +384,7 @@ Namespace Libraries.UI
                     changes.Add(Undo.UndoableChange.AddToList(newSystem, _project.FloorHeatingSettings.Systems, Nothing, "", -1))
                     ' The pipe model changes go into the same command as the systems, so one undo
                     ' removes the systems and any pipe models added for them.
-                    changes.AddRange(Products.Util.CheckForModelAndAdd(_project, newSystem.TubeModel))
+                    changes.AddRange(VelmeMex.Products.Util.CheckForModelAndAdd(_project, newSystem.TubeModel))
                 Next
 
                 ' An empty selection records no command.
@@ -467,7 +467,7 @@ Namespace Libraries.UI
                     ' library is searched before the user library, so the standard entry wins when
                     ' both hold the guid.
                     changes.Add(Undo.UndoableChange.AddToList(libSystem, _project.FloorHeatingSettings.Systems, Nothing, "", -1))
-                    changes.AddRange(Products.Util.CheckForModelAndAdd(_project, libSystem.TubeModel))
+                    changes.AddRange(VelmeMex.Products.Util.CheckForModelAndAdd(_project, libSystem.TubeModel))
 
                     Dim cmd As New Undo.Command(changes, Strings("Msg_ResetSystemValues", _CurrentFSystem.Name), AddressOf ReloadSystemNodes, True)
                     cmd.Execute(False)

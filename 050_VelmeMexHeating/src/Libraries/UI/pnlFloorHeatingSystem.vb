@@ -80,7 +80,7 @@ Partial Public Class pnlFloorHeatingSystem
 	Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
 	Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
 	Public Event FocusRibbonTab As IHasToolSet.FocusRibbonTabEventHandler Implements IHasToolSet.FocusRibbonTab
-	Public Event DeleteRibbonGroup As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
+	Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
 	Private _Units As Units
 	Private _frmSelectPipeFromLibrary As frmSelectLibProducts

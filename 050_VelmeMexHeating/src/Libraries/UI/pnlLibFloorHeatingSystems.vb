@@ -33,10 +33,10 @@ Public Class pnlLibFloorHeatingSystems
     Public Event GenericEvent(ByVal sender As Object, ByVal EventType As String, ByRef EventArgument As Object) Implements IRaisesGenericEvent.GenericEvent
     Public Event GetTool As Toolsets.IHasToolSet.GetToolEventHandler Implements Toolsets.IHasToolSet.GetTool
     Public Event UpdateVisualisedToolset(sender As Object, PreserveTabs As Boolean) Implements Toolsets.IHasToolSet.UpdateVisualisedToolset
-    Public Event FocusRibbonTab(sender As Object, TabKey As String) Implements Toolsets.IHasToolSet.FocusRibbonTab
-    Private Event DeleteRibbonGroup(ToolKeys As String()) Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
+    Public Event FocusRibbonTab As Toolsets.IHasToolSet.FocusRibbonTabEventHandler Implements Toolsets.IHasToolSet.FocusRibbonTab
+    Private Event DeleteRibbonGroup As Toolsets.IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements WindowsForms.Toolsets.IHasToolSet.DeleteRibbonGroupTools
 
-    Public Sub UpdateMyToolset(ByVal ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ByVal ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements Toolsets.IHasToolSet.UpdateMyToolset
         _Toolset.UpdateToolState(ToolKey, e)
     End Sub
 

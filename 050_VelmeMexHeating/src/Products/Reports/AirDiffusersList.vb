@@ -78,7 +78,7 @@ Namespace Products.Reports
         ''' <summary>
         ''' Renders the table to the document
         ''' </summary>
-        Public Sub FillContent()
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
 
             ' Content is cleared first so that calling this again rebuilds the section instead of
             ' appending a second copy.

@@ -135,24 +135,24 @@ Public Class BurnersList
                     ' A range "min - max" is shown only when the minimum is above zero. Zero or
                     ' negative shows the maximum alone.
                     If Model.OILmin > 0 Then
-                        strOIL = Util.Val(Model, "OILmin") & " - " & Util.Val(Model, "OILMax")
+                        strOIL = VelmeMex.Reports.Util.Val(Model, "OILmin") & " - " & VelmeMex.Reports.Util.Val(Model, "OILMax")
                     Else
-                        strOIL = Util.Val(Model, "OILMax")
+                        strOIL = VelmeMex.Reports.Util.Val(Model, "OILMax")
                     End If
                     If Model.Qmin > 0 Then
-                        strQ = Util.Val(Model, "Qmin") & " - " & Util.Val(Model, "Qmax")
+                        strQ = VelmeMex.Reports.Util.Val(Model, "Qmin") & " - " & VelmeMex.Reports.Util.Val(Model, "Qmax")
                     Else
-                        strQ = Util.Val(Model, "Qmax")
+                        strQ = VelmeMex.Reports.Util.Val(Model, "Qmax")
                     End If
 
-                    Dim tempstr = Model.PHASES & "~" & Util.Val(Model, "VOLTAGE") & "V " &
-                Util.Val(Model, "POWER") & "W"
+                    Dim tempstr = Model.PHASES & "~" & VelmeMex.Reports.Util.Val(Model, "VOLTAGE") & "V " &
+                VelmeMex.Reports.Util.Val(Model, "POWER") & "W"
                     .AddCell(Row.ToString())
                     .AddCell(Model.Name)
-                    .AddCell(Util.Val(Model, "Height"))
-                    .AddCell(Util.Val(Model, "Length"))
-                    .AddCell(Util.Val(Model, "Depth"))
-                    .AddCell(Util.Val(Model, "KG"))
+                    .AddCell(VelmeMex.Reports.Util.Val(Model, "Height"))
+                    .AddCell(VelmeMex.Reports.Util.Val(Model, "Length"))
+                    .AddCell(VelmeMex.Reports.Util.Val(Model, "Depth"))
+                    .AddCell(VelmeMex.Reports.Util.Val(Model, "KG"))
                     .AddCell(Model.ElectricalSupply)
                     .AddCell(strOIL)
                     .AddCell(strQ)

@@ -93,7 +93,7 @@ Namespace Products.Reports
 #End Region
 
         ''' <exclude></exclude>
-        Public Sub InitializeHeaderFooter() Implements VelmeMex.Documents.IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
 
             Dim PageString As String = Applications.SimpleLocalization.L("Page", "Σελίδα")
             Dim FromString As String = Applications.SimpleLocalization.L("from", "από")

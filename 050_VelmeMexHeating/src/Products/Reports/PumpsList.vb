@@ -62,7 +62,7 @@ Namespace Products.Reports
         '===============================================================================
         ''' <summary> Initialize header/footer </summary>
         '-------------------------------------------------------------------------------
-        Public Sub InitializeHeaderFooter() Implements VelmeMex.Documents.IDeferredProduction.InitializeHeaderFooter
+        Public Sub InitializeHeaderFooter()
             Dim pageText As String = Applications.SimpleLocalization.L("Page", "Σελίδα")
             Dim ofText As String = Applications.SimpleLocalization.L("from", "από")
             '

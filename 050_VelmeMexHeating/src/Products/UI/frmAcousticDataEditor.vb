@@ -211,11 +211,11 @@ Public Class frmAcousticDataEditor
     Private Sub ModelGridChanged(value As List(Of Vertex))
         Dim model As AirDiffuserModel = GetTableModels().Single(Function(m) m.guid.ToString() = Tree.SelectedNode.Name)
         ' Only the first and last grid points are used, and the grid must hold at least one point.
-        Dim firstRow As New Heating.Products.Util.AirDiffuserTechnicalDataRow() With {.Q = value.First().X,
+        Dim firstRow As New VelmeMex.Heating.Products.Util.AirDiffuserTechnicalDataRow() With {.Q = value.First().X,
             .Dpt = value.First().Y}
-        Dim lastRow As New Heating.Products.Util.AirDiffuserTechnicalDataRow() With {.Q = value.Last().X,
+        Dim lastRow As New VelmeMex.Heating.Products.Util.AirDiffuserTechnicalDataRow() With {.Q = value.Last().X,
             .Dpt = value.Last().Y}
-        Dim newTechnicalData As List(Of Heating.Products.Util.AirDiffuserTechnicalDataRow) _
+        Dim newTechnicalData As List(Of VelmeMex.Heating.Products.Util.AirDiffuserTechnicalDataRow) _
             = {firstRow, lastRow}.ToList()
         ' These two rows replace the first two technical rows and the rest are kept. For example,
         ' old rows r1..r4 become first, last, r3, r4.

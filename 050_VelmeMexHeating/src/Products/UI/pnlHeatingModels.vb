@@ -25,9 +25,9 @@ Public Class pnlHeatingModels
 
     Public Event DataChanged(ByVal cmd As VelmeMex.Undo.Command, ByVal sender As Object) Implements Undo.IDataChanger.DataChanged
     Public Event GenericEvent(ByVal sender As Object, ByVal Type As String, ByRef args As Object) Implements IRaisesGenericEvent.GenericEvent
-    Public Event AfterModelSelected(ByVal sender As IModelMainPanel, ByVal model As Model) Implements IModelMainPanel.AfterModelSelected
+    Public Event AfterModelSelected As IModelMainPanel.AfterModelSelectedEventHandler Implements IModelMainPanel.AfterModelSelected
 
-    Public Property pnlProducts As IProductsContainer Implements IModelMainPanel.pnlProducts
+    Public Property pnlProducts As IProductsContainer
 
     Public Property ActiveModel As Model Implements IModelMainPanel.ActiveModel
         Get
@@ -126,10 +126,10 @@ Public Class pnlHeatingModels
         Call Heating.Sketches.Util.Update3DDrawing(ActiveModel, vd, HasDrawing, RenderMode, Nothing)
     End Sub
 
-    Public Sub xPropGrid_ChangedData(ByVal sender As XControl, ByVal cmd As Undo.Command, ByVal propertyItem As PropData, ByVal boundObject As Object)
+    Public Sub xPropGrid_ChangedData(ByVal sender As XControl, ByVal cmd As Undo.Command, ByVal propertyItem As PropData, ByVal boundObject As Object) Implements IModelMainPanel.xPropGrid_ChangedData
     End Sub
 
-    Public Sub xPropGrid_PropertyButtonClicked(ByVal sender As XPropertyGrid, ByVal PropData As PropData)
+    Public Sub xPropGrid_PropertyButtonClicked(ByVal sender As XPropertyGrid, ByVal PropData As PropData) Implements IModelMainPanel.xPropGrid_PropertyButtonClicked
     End Sub
 
     Public Function Action(ByVal cmd As String, Optional ByVal arg As Object = Nothing) As Boolean Implements IReceivesActions.Action, IModelMainPanel.Action

@@ -22,7 +22,7 @@ Namespace Products.UI
 Public Class pnlRadiatorModels
     Implements IModelMainPanel, IRaisesGenericEvent, IReceivesActions, ILocalizable
 
-    Public Property pnlProducts As IProductsContainer Implements IModelMainPanel.pnlProducts
+    Public Property pnlProducts As IProductsContainer
     ''' <summary>
     ''' These fixed settings are shared by RadConSettings and UpdateSketch. Changing them changes
     ''' every sketch drawn from this panel.
@@ -90,7 +90,7 @@ Public Class pnlRadiatorModels
     ''' Selected rows come first. The active model is appended only if it is not already selected,
     ''' so a lone active row still counts.
     ''' </summary>
-    Public ReadOnly Property SelectedModels As List(Of Model) Implements IModelMainPanel.SelectedModels
+    Public ReadOnly Property SelectedModels As List(Of Model)
         Get
             Dim lista As New List(Of Model)
             Dim enu As Infragistics.Win.UltraWinGrid.RowEnumerator = GridModels.Selected.Rows.GetEnumerator()
@@ -312,7 +312,7 @@ Public Class pnlRadiatorModels
         Heating.Sketches.Util.Update3DDrawing(ActiveModel, vd, HasDrawing, RenderMode, _RadConSettings)
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IModelMainPanel.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
 
     End Sub
 
@@ -751,14 +751,14 @@ Public Class pnlRadiatorModels
 
     End Sub
 
-    Public Sub xPropGrid_ChangedData(sender As XControl, cmd As Command, propertyItem As VelmeMex.WindowsForms.PropertiesGrid.PropData, boundObject As Object)
+    Public Sub xPropGrid_ChangedData(sender As XControl, cmd As Command, propertyItem As VelmeMex.WindowsForms.PropertiesGrid.PropData, boundObject As Object) Implements IModelMainPanel.xPropGrid_ChangedData
     End Sub
 
     ''' <summary>
     ''' Only the RadiatorType button is handled. It does nothing for tables that are not
     ''' RadiatorTable, and the dialog's changes are raised as one Command.
     ''' </summary>
-    Public Sub xPropGrid_PropertyButtonClicked(sender As XPropertyGrid, PropData As PropertiesGrid.PropData)
+    Public Sub xPropGrid_PropertyButtonClicked(sender As XPropertyGrid, PropData As PropertiesGrid.PropData) Implements IModelMainPanel.xPropGrid_PropertyButtonClicked
         Select Case PropData.Path.ToLowerInvariant
             Case "RadiatorType".ToLowerInvariant
                 Dim rt As RadiatorTable = TryCast(pnlProducts.CurrentTable, RadiatorTable)

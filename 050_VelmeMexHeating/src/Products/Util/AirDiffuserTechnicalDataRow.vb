@@ -120,9 +120,9 @@ Public Class AirDiffuserTechnicalDataRow
     ''' </summary>
     Public ReadOnly Property LWAs() As String
         Get
-            If Me.Prefix_LWA = SoundLevelPrefix.Less Then
+            If Me.Prefix_LWA = SoundLevelPrefix.LessThan Then
                 Return String.Format("< {0:N0}", Me.LWA)
-            ElseIf Me.Prefix_LWA = SoundLevelPrefix.Higher Then
+            ElseIf Me.Prefix_LWA = SoundLevelPrefix.GreaterThan Then
                 Return String.Format("> {0:N0}", Me.LWA)
             Else
                 Return String.Format("{0:N0}", Me.LWA)
@@ -249,7 +249,7 @@ End Class
     Private _Dpmin As New DataTypes.TDoubleU(0.1, 2801, , , , , 1, "Ymin", "", True, "Cat_GraphParameters")
     Private _Dpmax As New DataTypes.TDoubleU(10, 2801, , , , , 1, "Ymax", "", True, "Cat_GraphParameters")
 
-    Private _IsoAcousticCurves As New DataTypes.TList(Of Products.Util.IsoAcousticCurve)
+    Private _IsoAcousticCurves As New DataTypes.TList(Of Products.IsoAcousticCurve)
 
     Protected _guid As Guid = Guid.NewGuid
 
@@ -341,11 +341,11 @@ End Class
         End Set
     End Property
 
-    Public Property IsoAcousticCurves() As DataTypes.TList(Of Products.Util.IsoAcousticCurve)
+    Public Property IsoAcousticCurves() As DataTypes.TList(Of Products.IsoAcousticCurve)
         Get
             Return Me._IsoAcousticCurves
         End Get
-        Set(ByVal Value As DataTypes.TList(Of Products.Util.IsoAcousticCurve))
+        Set(ByVal Value As DataTypes.TList(Of Products.IsoAcousticCurve))
             ' Replaces the whole curve list, so any reference held to the old list no longer
             ' follows this object.
             Me._IsoAcousticCurves = Value

@@ -35,7 +35,7 @@ Namespace Reports.HeatLoad
             End If
         End Sub
 
-        Public Sub FillContent() Implements IDeferredProduction.Produce
+        Public Sub FillContent() Implements IDeferredProduction.FillContent
             ' Clearing first lets Produce run again without duplicating content.
             Me.Content.Clear()
 

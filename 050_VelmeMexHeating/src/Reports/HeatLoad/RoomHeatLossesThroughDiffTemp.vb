@@ -18,15 +18,15 @@ Public Class RoomHeatLossesThroughDiffTemp
         Me.heatRoom = room
     End Sub
 
-    Friend Function GetElements() As List(Of Element)
+    Friend Function GetElements() As List(Of VelmeMex.Documents.Element)
 
-        Dim surfaces = heatRoom.GetSurfaces(SurfaceHeatingType.diffTemp).ToList()
-        Dim toBothSides = heatRoom.ArchRoom.ThermalBridges.Where(Function(b) (Not b.Surface Is Nothing AndAlso b.Surface.ContactType = SurfaceContactType.diffTemp) OrElse b.ContactType = SurfaceHeatingType.diffTemp).ToList()
+        Dim surfaces = heatRoom.GetSurfaces(SurfaceHeatingType.ToHeatedSpace_DifferentTemperature).ToList()
+        Dim toBothSides = heatRoom.ArchRoom.ThermalBridges.Where(Function(b) (Not b.Surface Is Nothing AndAlso b.Surface.ContactType = SurfaceContactType.diffTemp) OrElse b.ContactType = SurfaceHeatingType.ToHeatedSpace_DifferentTemperature).ToList()
 
         ' A room with no such surfaces gets no section at all, not even a heading.
-        If Not surfaces.Any() Then Return New List(Of Element)
+        If Not surfaces.Any() Then Return New List(Of VelmeMex.Documents.Element)
 
-        Dim elements As New List(Of Element)
+        Dim elements As New List(Of VelmeMex.Documents.Element)
         Dim header = L("Heat losses to spaces heated at different temperatures", "Θερμικές απώλειες προς χώρους θερμαινόμενους σε διαφορετική θερμοκρασία") + " (H<sub>T,ij</sub>)"
         elements.Add(New Paragraph(header, doc.Heading3))
         If surfaces.Any() Then elements.Add(GetSurfacesTable(surfaces))

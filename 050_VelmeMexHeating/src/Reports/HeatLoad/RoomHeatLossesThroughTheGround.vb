@@ -16,12 +16,12 @@ Namespace Reports.HeatLoad
             Me.room = room
         End Sub
 
-        Friend Function GetElements() As List(Of Element)
-            Dim groundSurfaces = room.GetSurfaces(SurfaceHeatingType.Foundation).ToList
+        Friend Function GetElements() As List(Of VelmeMex.Documents.Element)
+            Dim groundSurfaces = room.GetSurfaces(SurfaceHeatingType.ToGround).ToList
             ' A room with no foundation surfaces gets no section at all, not even the heading.
-            If Not groundSurfaces.Any Then Return New List(Of Element)
+            If Not groundSurfaces.Any Then Return New List(Of VelmeMex.Documents.Element)
 
-            Dim elements As New List(Of Element)
+            Dim elements As New List(Of VelmeMex.Documents.Element)
 
             Dim t = SimpleLocalization.L("Heat losses through the ground", "Θερμικές απώλειες μέσω του εδάφους") & " (H<sub>T,ig</sub>)"
             elements.Add(New Paragraph(t, document.Heading3))
@@ -43,7 +43,7 @@ Namespace Reports.HeatLoad
         End Function
 
         Private Function GetSurfacesTable(surfaces As List(Of Surface)) As Table
-            Dim elements As New List(Of Element)
+            Dim elements As New List(Of VelmeMex.Documents.Element)
 
             Dim table = New Table(document.Sections.First.PageNetWidth, {5, 10, 45, 13, 13, 14})
             SurfaceTableHeaderCells.ForEach(Sub(h) table.AddCell(h, Nothing, headerColor, HorizontalAlignments.Center, VerticalAlignments.Center))

@@ -25,9 +25,9 @@ Namespace Reports.HeatLoad
         ''' </summary>
         Friend Function GetElements() As List(Of Element)
 
-            Dim surfaces = room.GetSurfaces(SurfaceHeatingType.TransmissionToUnheated).ToList
+            Dim surfaces = room.GetSurfaces(SurfaceHeatingType.ToUnheatedSpace).ToList
             Dim thermalBridges = room.ArchRoom.ThermalBridges.
-                                    Where(Function(b) b.ContactType = SurfaceHeatingType.TransmissionToUnheated).
+                                    Where(Function(b) b.ContactType = SurfaceHeatingType.ToUnheatedSpace).
                                     ToList
 
             ' With no surfaces of this type the whole section is omitted, including the thermal

@@ -17,7 +17,7 @@ Namespace Reports.HeatLoad
         End Sub
 
         Friend Function GetElements() As List(Of Documents.Element)
-            Dim surfaces As List(Of Surface) = room.GetSurfaces(SurfaceHeatingType.HeatedToExterior).ToList
+            Dim surfaces As List(Of Surface) = room.GetSurfaces(SurfaceHeatingType.ToExterior).ToList
             Dim thermalBridges As List(Of ThermalBridge) = room.ArchRoom.ThermalBridges.Where(Function(b)
                                                                                                   ' A bridge counts as exterior if the surface it sits
                                                                                                   ' on is external, or if it has no surface but its

@@ -218,9 +218,9 @@ Public Class pnlBuildingSummary
         doc.Title = doc.Sections(0).Title
         doc.Sections(0).ForceEvenPageCount = False
         ' License restrictions are read again for each print, not cached.
-        doc.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
-        doc.IsWatermarked = License.Instance.Restrictions.WatermarkedReports
-        PDFConverter.ProduceAndShow(doc, "", License.Instance.WatermarkText1)
+        doc.IsPrintRestricted = Not Licensing.License.Instance.Restrictions.CanPrint
+        doc.IsWatermarked = Licensing.License.Instance.Restrictions.WatermarkedReports
+        PDFConverter.ProduceAndShow(doc, "", Licensing.License.Instance.WatermarkText1)
     End Sub
 
     Private Sub AutoSizeColumns()

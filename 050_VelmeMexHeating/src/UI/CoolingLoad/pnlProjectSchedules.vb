@@ -77,7 +77,7 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
         Return Toolset.GetToolset("TabCoolingLoad", String.Empty, New List(Of RibbonGroup) From {group, exportGroup})
     End Function
 
-    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs)
+    Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ' Uses the cached field, so ToolSet must have been read at least once before this is
         ' called.
         _toolset.UpdateToolState(ToolKey, e)

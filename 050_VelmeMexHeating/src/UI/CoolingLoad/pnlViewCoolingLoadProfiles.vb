@@ -30,7 +30,7 @@ Public Class pnlViewCoolingLoadProfiles
     Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event FocusRibbonTab(ByVal TabKey As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event DeleteRibbonGroupTools(Keys As List(Of String)) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
     Public ReadOnly Property HelpTopic As String = "project/climatisation/cooling-loads-results/cooling-load-diagram" Implements IHasHelp.HelpTopic
 

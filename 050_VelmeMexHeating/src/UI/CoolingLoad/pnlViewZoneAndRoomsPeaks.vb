@@ -13,7 +13,7 @@ Public Class pnlViewZoneAndRoomsPeaks
     Public Event GetTool As IHasToolSet.GetToolEventHandler Implements IHasToolSet.GetTool
     Public Event UpdateVisualisedToolset As IHasToolSet.UpdateVisualisedToolsetEventHandler Implements IHasToolSet.UpdateVisualisedToolset
     Public Event FocusRibbonTab(obj As String) Implements IHasToolSet.FocusRibbonTab
-    Public Event DeleteRibbonGroupTools(ByVal ToolsetTabKey As String, ByVal GroupKey As String) Implements IHasToolSet.DeleteRibbonGroupTools
+    Public Event DeleteRibbonGroupTools As IHasToolSet.DeleteRibbonGroupToolsEventHandler Implements IHasToolSet.DeleteRibbonGroupTools
 
     Private xGridRoomPeaks As XGrid
     Private WithEvents _xControls As XControlList

@@ -42,7 +42,7 @@ Partial Public Class pnlHeatLoad
             Get
                 Return New List(Of ContactTypeButton) From {
                     New ContactTypeButton(SurfaceHeatingType.ToExterior),
-                    New ContactTypeButton(SurfaceHeatingType.UnheatedSpace),
+                    New ContactTypeButton(SurfaceHeatingType.ToUnheatedSpace),
                     New ContactTypeButton(SurfaceHeatingType.ToHeatedSpace),
                     New ContactTypeButton(SurfaceHeatingType.ToHeatedSpace_DifferentTemperature),
                     New ContactTypeButton(SurfaceHeatingType.ToGround),

@@ -414,10 +414,10 @@ Namespace Global.VelmeMex.Drawings.Charts
                     Case Actions.JustBrowsing
                         Dim LineColor As System.Drawing.Color = Black
                         If d IsNot Nothing Then LineColor = d.PenColor
-                        _vd.SetCursor(CursorType.HandPointing)
+                        _vd.SetCursor(CursorType.Pan)
                         Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, LineColor))
                     Case Actions.AddMark
-                        _vd.SetCursor(CursorType.HandPointing)
+                        _vd.SetCursor(CursorType.Pan)
                         Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, Black))
                     Case Actions.AddLine
                         ' AddLine shows a vertical line across the full axes height and reads out
@@ -427,7 +427,7 @@ Namespace Global.VelmeMex.Drawings.Charts
                         Dim l As New vdLine(Me.Document, p1.TogPoint, p2.TogPoint)
                         l.PenColor.SystemColor = Black
                         Garbage.Add(l)
-                        _vd.SetCursor(CursorType.HandPointing)
+                        _vd.SetCursor(CursorType.Pan)
                         Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, Red, False))
                 End Select
             Else
