@@ -1234,6 +1234,8 @@ Public Class Units
 					baseValue = nValue
 				Case Power.kWPerM2
 					baseValue = nValue * 1000
+				Case Power.kW
+					baseValue = nValue * 1000
 			End Select
 			Select Case ToUnit
 				Case Power.BTU_per_hour
@@ -1243,6 +1245,8 @@ Public Class Units
 				Case Power.Watt
 					result = baseValue
 				Case Power.kWPerM2
+					result = baseValue / 1000
+				Case Power.kW
 					result = baseValue / 1000
 			End Select
 			Return result
@@ -1950,6 +1954,8 @@ Public Class Units
 		BTU_per_hour = 103
 		''' <summary>kW per m² of surface: the unit the weather files keep solar heat gain factors in; converting it to another power unit gives that unit per m².</summary>
 		kWPerM2 = 104
+		''' <summary>Kilowatt: 1 kW = 1000 W; the unit cooling loads are stored in.</summary>
+		kW = 105
 	End Enum
 	Public Enum SoundPowerLevel
 		dbA = 9001

@@ -310,16 +310,15 @@ Namespace Products
             'Ανακατεύθυνση στην wize φορά!
             line.EnsureAntiClockwise()
 
-            ' Sketch mode gets no caps, the shaded mode gets AlphaKapakia and every other mode
-            ' gets Kapakia.
-            Dim extrude_Style As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.None
+            ' Sketch mode gets no caps and every other mode, shaded included, gets filled caps.
+            Dim extrude_Style As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.No
             Select Case RenderMode
                 Case ViewTypes3D.SketchiesEtoimes
-                    extrude_Style = CommonSketches.KapakiaStyles.None
+                    extrude_Style = CommonSketches.KapakiaStyles.No
                 Case ViewTypes3D.ShadedEtoimes
-                    extrude_Style = CommonSketches.KapakiaStyles.AlphaKapakia
+                    extrude_Style = CommonSketches.KapakiaStyles.Faces
                 Case Else
-                    extrude_Style = CommonSketches.KapakiaStyles.Kapakia
+                    extrude_Style = CommonSketches.KapakiaStyles.Faces
             End Select
 
             ' The loop runs NumberOfModules + 1 times. The last pass, m = NumberOfModules, draws

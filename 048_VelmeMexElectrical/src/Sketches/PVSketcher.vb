@@ -26,11 +26,11 @@ Namespace Sketches
             Dim doc = docComp.Document
             doc.Model.Entities.AddItems(figures)
             Dim northAngle As New NorthAngle(bBox.BottomCenter.PolarDown(1), 0.5, floor)
-            Dim northAngleFig As Sketch = Sketcher2D.GetNorthAngleSketch(doc, northAngle)
+            Dim northAngleFig As Sketch = Sketcher2D.GetNorthAngleSketch(doc, northAngle, False, VelmeMex.Applications.Application.Current.Language)
             doc.Model.Entities.AddItems(northAngleFig.Figures.ToArray)
             ' Zoom after adding the arrow so the saved page frames both the sketch and the arrow.
             doc.ZoomExtents()
-            doc.Redraw()
+            doc.Redraw(True)
             Return SaveToTempFile(doc)
         End Function
 
@@ -58,7 +58,7 @@ Namespace Sketches
             Dim camera As Point = center.Polar(Angle.RToD(pvstring.AzimuthAngle + 15, False), 10).WithExtraZ(3)
             doc.CommandAction.LookAt(camera.TogPoint, center.TogPoint)
             doc.ActiveLayOut.ViewSize = 20
-            doc.Redraw()
+            doc.Redraw(True)
             Return SaveToTempFile(doc)
         End Function
 

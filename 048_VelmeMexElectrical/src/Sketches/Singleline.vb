@@ -1514,7 +1514,7 @@ Public Class Singleline
                 figs.Add(fig)
             End If
         Next
-        Dim cell1 As New Cell(figs, Cell.HorizontalAlignments.Centered, Cell.VerticalAlignments.Centered)
+        Dim cell1 As New Cell(figs, Cell.HorizontalAlignments.Center, Cell.VerticalAlignments.Middle)
         cell1.Padding = 1
         result.Add(cell1)
 
@@ -1522,7 +1522,7 @@ Public Class Singleline
         Dim t1 As VectorDraw.Professional.vdFigures.vdText = vdUtil.Figures.GetVDText(doc, "  " & m.LibMaterial.Name & "  ", 3, New VelmeMex.Geometry.Point(0, 0))
         Dim list1 = New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         list1.Add(t1)
-        Dim cell2 As New Cell(list1, Cell.HorizontalAlignments.Centered, Cell.VerticalAlignments.Centered)
+        Dim cell2 As New Cell(list1, Cell.HorizontalAlignments.Center, Cell.VerticalAlignments.Middle)
         cell2.Padding = 0.5
         result.Add(cell2)
         Return result
@@ -1551,14 +1551,14 @@ Public Class Singleline
         For i As Integer = 0 To SymbolsPerPage - 1
             ' The last table is padded with empty cells so every page keeps the full 3 x 5 grid.
             Dim s As Symbol = If(i < symbols.Count, symbols(i), Nothing)
-            cells.Add(New Cell(GetSymbolFigures(s), Cell.HorizontalAlignments.Centered, Cell.VerticalAlignments.Centered))
+            cells.Add(New Cell(GetSymbolFigures(s), Cell.HorizontalAlignments.Center, Cell.VerticalAlignments.Middle))
         Next
         Dim res As New Table(TSystem.ArrayUtil.To2dArray(cells, LegendColumns))
         ' With LegendRectangle from (-10,-225) to (390,15), columns are 400 / 3 (about 133.3) wide
         ' and rows are 240 / 5 = 48 high.
         res = res.WithAllColumnsWidth(LegendRectangle.Width / LegendColumns) _
                 .WithAllRowsHeight(LegendRectangle.Height / LegendRows) _
-                .WithAllCellsAlignment(Cell.HorizontalAlignments.Left, Cell.VerticalAlignments.Centered)
+                .WithAllCellsAlignment(Cell.HorizontalAlignments.Left, Cell.VerticalAlignments.Middle)
         res = res.WithAllCellsPadding(5)
         Return res
     End Function

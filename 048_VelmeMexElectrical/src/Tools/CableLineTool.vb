@@ -339,18 +339,18 @@ Class CableLineTool
     End Property
 
     Private Sub InitializeToolset()
-        _Toolset = New Toolset(ToolsetKey:="CableLineEditor")
-        Dim Tab = New RibbonTab(TabKey:="TabModel", Caption:="Model", Visible:=True)
+        _Toolset = New Toolset(name:="CableLineEditor")
+        Dim Tab = New RibbonTab(key:="TabModel", Caption:="Model", Visible:=True)
         _Toolset.Ribbon.Tabs.Add(Tab)
-        Dim Group As New RibbonGroup(GroupKey:="GroupCableLine", Caption:=_Strings.LocalizedString("CableLine"))
+        Dim Group As New RibbonGroup(Key:="GroupCableLine", Caption:=_Strings.LocalizedString("CableLine"))
         Tab.Groups.Add(Group)
         Dim pCableTools As New PopupMenu("CableToolMode", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png")
 
         Dim CreateCableButton As New OptionButton("CreateCable", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png", "CableMode", Tool.ToolSize.Large, "", Nothing, True)
         pCableTools.Tools.Add(CreateCableButton)
-        Dim CableAddVertexButton As New OptionButton(Key:="CableAddVertex", Caption:=_Strings.LocalizedString("Tool_AddVertex"), ToolTip:=_Strings.LocalizedString("Tooltip_AddVertex"), SmallImageFile:="drawings\pline-vertex_add-16.png", LargeImageFile:="drawings\pline-vertex_add-32.png", ButtonGroup:="CableMode")
+        Dim CableAddVertexButton As New OptionButton(Key:="CableAddVertex", Caption:=_Strings.LocalizedString("Tool_AddVertex"), ToolTip:=_Strings.LocalizedString("Tooltip_AddVertex"), IconSmall:="drawings\pline-vertex_add-16.png", IconLarge:="drawings\pline-vertex_add-32.png", OptionGroup:="CableMode")
         pCableTools.Tools.Add(CableAddVertexButton)
-        Dim CableDeleteVertexButton As New OptionButton(Key:="CableDeleteVertex", Caption:=_Strings.LocalizedString("Tool_DeleteVertex"), ToolTip:=_Strings.LocalizedString("Tooltip_DeleteVertex"), SmallImageFile:="drawings\pline-vertex_delete-16.png", LargeImageFile:="drawings\pline-vertex_delete-32.png", ButtonGroup:="CableMode")
+        Dim CableDeleteVertexButton As New OptionButton(Key:="CableDeleteVertex", Caption:=_Strings.LocalizedString("Tool_DeleteVertex"), ToolTip:=_Strings.LocalizedString("Tooltip_DeleteVertex"), IconSmall:="drawings\pline-vertex_delete-16.png", IconLarge:="drawings\pline-vertex_delete-32.png", OptionGroup:="CableMode")
         pCableTools.Tools.Add(CableDeleteVertexButton)
 
         Group.AddTool(pCableTools)
@@ -359,35 +359,35 @@ Class CableLineTool
         pColorPicker.SelectedColor = _Project.ToolSettings.CableLineColor
         Group.AddTool(pColorPicker)
 
-        Dim pNudPenWidth As New NumericUpDown(Key:="CableLinePenWidth", Caption:=_Strings.LocalizedString("Thickness"), Value:=_Project.ToolSettings.CableLinePenWidth, Increment:=0.01, Maximum:=5, Minimum:=0, DropDownWidth:=50, Alignment:=HorizontalAlignment.Right, NumberOfDigits:=3, Formatstring:="g1")
+        Dim pNudPenWidth As New NumericUpDown(Key:="CableLinePenWidth", Caption:=_Strings.LocalizedString("Thickness"), Value:=_Project.ToolSettings.CableLinePenWidth, Increment:=0.01, Max:=5, Min:=0, Width:=50, TextAlignment:=HorizontalAlignment.Right, DecimalPlaces:=3, ButtonGroup:="g1")
         Group.Tools.Add(pNudPenWidth)
 
-        Dim SelectCableLinePenWidth As New Button(Key:="CableLineSelectPenWidth", Caption:="", ToolTip:=_Strings.LocalizedString("Tool_CableLineSelectPenWidth"), SmallImageFile:="Common\binoculars_16.png", LargeImageFile:="Common\binoculars_16.png", ButtonGroup:="g1")
+        Dim SelectCableLinePenWidth As New Button(Key:="CableLineSelectPenWidth", Caption:="", ToolTip:=_Strings.LocalizedString("Tool_CableLineSelectPenWidth"), IconSmall:="Common\binoculars_16.png", IconLarge:="Common\binoculars_16.png", ButtonGroup:="g1")
         Group.Tools.Add(SelectCableLinePenWidth)
 
         Dim Label = New Label(Key:="LblCableLineStyle", Caption:=_Strings.LocalizedString("Tool_LblCableLineStyle"), ButtonGroup:="g2")
         Group.Tools.Add(Label)
 
-        Dim Styles As New Combobox(Key:="CableLineStyle", Style:=Combobox.ComboboxStyle.DropDownList, DropDownWidth:=110)
+        Dim Styles As New Combobox(Key:="CableLineStyle", Style:=Combobox.ComboboxStyle.DropDownList, Width:=110)
         Styles.ButtonGroup = "g2"
 
         For Each item In Drawings.General.LineTypesImages(New String() {"SOLID", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0"})
-            Styles.Items.Add(New ComboboxItem(item.Key, item.Key, item.Value))
+            Styles.Items.Add(New ComboboxItem(item.Key, item.Key) With {.Image = item.Value})
         Next
         Styles.Value = _Project.ToolSettings.CableLineType
         Group.Tools.Add(Styles)
 
-        Dim btnAutoJunction = New StateButton(Key:="AutoJunction", Caption:=_Strings.LocalizedString("Tool_AutoJunction"), Tooltip:=_Strings.LocalizedString("Tooltip_AutoJunction"), SmallImageFile:="electrical\junction_auto_16.png", LargeImageFile:="electrical\junction_auto_32.png", State:=_Project.ToolSettings.AutoCreateCableJunction)
+        Dim btnAutoJunction = New StateButton(Key:="AutoJunction", Caption:=_Strings.LocalizedString("Tool_AutoJunction"), Tooltip:=_Strings.LocalizedString("Tooltip_AutoJunction"), IconSmall:="electrical\junction_auto_16.png", IconLarge:="electrical\junction_auto_32.png", Value:=_Project.ToolSettings.AutoCreateCableJunction)
         Group.Tools.Add(btnAutoJunction)
-        Dim btnAutoSuggest = New StateButton("AutoSuggest", _Strings.LocalizedString("SuggestRoute"), _Strings.LocalizedString("SuggestRoute_Tooltip"), "electrical\suggest_path_32.png", "electrical\suggest_path_32.png", State:=_Project.ToolSettings.AutoSuggestCableRoutes)
+        Dim btnAutoSuggest = New StateButton("AutoSuggest", _Strings.LocalizedString("SuggestRoute"), _Strings.LocalizedString("SuggestRoute_Tooltip"), "electrical\suggest_path_32.png", "electrical\suggest_path_32.png", Value:=_Project.ToolSettings.AutoSuggestCableRoutes)
         Group.Tools.Add(btnAutoSuggest)
     End Sub
 
     Public Function SelectedCableLineToolset(c As CableLine) As Toolset
-        Dim tSet = New Toolset(ToolsetKey:="CableLineEditor")
-        Dim Tab = New RibbonTab(TabKey:="TabModel", Caption:="Model", Visible:=True)
+        Dim tSet = New Toolset(name:="CableLineEditor")
+        Dim Tab = New RibbonTab(key:="TabModel", Caption:="Model", Visible:=True)
         tSet.Ribbon.Tabs.Add(Tab)
-        Dim Group As New RibbonGroup(GroupKey:="GroupEditCableLine", Caption:=_Strings.LocalizedString("CableLine"))
+        Dim Group As New RibbonGroup(Key:="GroupEditCableLine", Caption:=_Strings.LocalizedString("CableLine"))
         Tab.Groups.Add(Group)
         Group.AddTool("CableAddVertexBtn", _Strings.LocalizedString("Tool_AddVertex"), _Strings.LocalizedString("Tooltip_AddVertex"), Tool.ToolType.Button, "drawings\pline-vertex_add-16.png", "drawings\pline-vertex_add-32.png", Tool.ToolSize.Large)
         Group.AddTool("CableDeleteVertexBtn", _Strings.LocalizedString("Tool_DeleteVertex"), _Strings.LocalizedString("Tooltip_DeleteVertex"), Tool.ToolType.Button, "drawings\pline-vertex_delete-16.png", "drawings\pline-vertex_delete-32.png", Tool.ToolSize.Large)

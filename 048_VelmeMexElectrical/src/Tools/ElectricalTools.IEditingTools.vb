@@ -35,7 +35,7 @@ Namespace Tools
                     If StringPlan IsNot Nothing Then PV_StringTool.ShowOutput(StringPlan)
                 Case "PVStringReport".ToLowerInvariant
                     Dim StringPlan = Building.ActiveFloor.Selection.OfType(Of PVStringFloorPlan)().FirstOrDefault
-                    If StringPlan IsNot Nothing Then PV_StringTool.ProduceReport(StringPlan, _project, asynCall:=Not Velmemex.tsystem.UnitTestsUtil.InUnitTests)
+                    If StringPlan IsNot Nothing Then PV_StringTool.ProduceReport(StringPlan, _project, openAfterProduction:=Not Velmemex.tsystem.UnitTestsUtil.InUnitTests)
                 Case "getdefaultsnapper"
                     ' Anything other than a vdDocument gives no snapper rather than an error.
                     Dim [doc] As VectorDraw.Professional.vdObjects.vdDocument = TryCast(arg, VectorDraw.Professional.vdObjects.vdDocument)
@@ -44,7 +44,7 @@ Namespace Tools
                     End If
                     ' The snapper snaps to the floor plan first, then to the edges of walls, slabs
                     ' and columns.
-                    Return New PointSnapper(Building, doc, PointSnapper.Options.SnapNotFixedEndpoints).TrySnapToFloorPlan().TrySnapToWalls(PointSnapper.ArchitectualElementSnapOptions.Edges, Nothing).TrySnapToSlabs(PointSnapper.ArchitectualElementSnapOptions.Edges, Nothing).TrySnapToColumns(PointSnapper.ArchitectualElementSnapOptions.Edges, Nothing)
+                    Return New PointSnapper(Building, doc, PointSnapper.Options.Standard).TrySnapToFloorPlan().TrySnapToWalls(PointSnapper.ArchitectualElementSnapOptions.SnapToEdges, Nothing).TrySnapToSlabs(PointSnapper.ArchitectualElementSnapOptions.SnapToEdges, Nothing).TrySnapToColumns(PointSnapper.ArchitectualElementSnapOptions.SnapToEdges, Nothing)
             End Select
             ' Every command reaches the solar tools, including those handled above; only
             ' "getdefaultsnapper" returns before this.
@@ -61,7 +61,7 @@ Namespace Tools
                 ' Turns the on-screen proximity threshold into drawing units, e.g. 5 pixels at a
                 ' pixel size of 0.02 gives a tolerance of 0.1 units.
                 Dim SnapOnCableVertexToleranceInUnits As Double = Building.DefaultValues.PointProximityThresholdPixels * VDControl.BaseControl.ActiveDocument.ActiveLayOut.PixelSize
-                Return CableLineTool.GetMoveChanges(FromPoint, ToPoint, CType(l, CableLine), Building.SnapSettings.SnapToObjects, Building.GetRooms(Building.ActiveFloor), SnapOnCableVertexToleranceInUnits:=SnapOnCableVertexToleranceInUnits)
+                Return CableLineTool.GetMoveChanges(FromPoint, ToPoint, CType(l, CableLine), Building.SnapSettings.SnapToObjects, Building.GetRooms(Building.ActiveFloor), pixelOff:=SnapOnCableVertexToleranceInUnits)
             ElseIf TypeOf l Is PVStringFloorPlan Then
                 Return PV_StringTool.GetMoveChanges(FromPoint, ToPoint, CType(l, PVStringFloorPlan))
             ElseIf TypeOf l Is Inverter_Symbol Then
@@ -130,16 +130,16 @@ Namespace Tools
                 ' Top-left is the centre moved half the width left and half the height up, e.g.
                 ' centre plus (-8, +4) for a 16x8 box.
                 Dim newTopLeft As New Point(FloorLegend.BoundingBox.Center)
-                newTopLeft.Displace(ln:=New Line(New Point, New Point(x:=-newBoxWidth / 2)))
-                newTopLeft.Displace(ln:=New Line(New Point, New Point(y:=newBoxHeight / 2)))
+                newTopLeft.Displace(New Line(New Point, New Point(-newBoxWidth / 2, 0)))
+                newTopLeft.Displace(New Line(New Point, New Point(0, newBoxHeight / 2)))
 
                 ' Top-left and scale go into the same change list, so undo restores both together.
-                l.Add(New UndoableChange(Subject:=FloorLegend, propertyname:=NameOf(FloorLegend.TopLeft), newvalue:=newTopLeft, oldvalue:=FloorLegend.TopLeft))
-                l.Add(New UndoableChange(Subject:=FloorLegend, propertyname:=NameOf(FloorLegend.Scale), newvalue:=NewScale, oldvalue:=FloorLegend.Scale))
+                l.Add(New UndoableChange(dataObject:=FloorLegend, propertyname:=NameOf(FloorLegend.TopLeft), newvalue:=newTopLeft, oldvalue:=FloorLegend.TopLeft))
+                l.Add(New UndoableChange(dataObject:=FloorLegend, propertyname:=NameOf(FloorLegend.Scale), newvalue:=NewScale, oldvalue:=FloorLegend.Scale))
             Else
                 Dim nValue As New Point(FloorLegend.TopLeft)
-                nValue.Displace(ln:=New Line(FromPoint, CurrentPoint))
-                l.Add(New UndoableChange(Subject:=FloorLegend, propertyname:=NameOf(FloorLegend.TopLeft), newvalue:=nValue, oldvalue:=FloorLegend.TopLeft))
+                nValue.Displace(New Line(FromPoint, CurrentPoint))
+                l.Add(New UndoableChange(dataObject:=FloorLegend, propertyname:=NameOf(FloorLegend.TopLeft), newvalue:=nValue, oldvalue:=FloorLegend.TopLeft))
             End If
 
             Return l
@@ -162,15 +162,15 @@ Namespace Tools
                 newBoxWidth = CurrentWidth * NewScale
                 newBoxHeight = CurrentHeight * NewScale
                 Dim newTopLeft As New Point(FloorStamp.BoundingBox.Center)
-                newTopLeft.Displace(ln:=New Line(New Point, New Point(x:=-newBoxWidth / 2)))
-                newTopLeft.Displace(ln:=New Line(New Point, New Point(y:=newBoxHeight / 2)))
+                newTopLeft.Displace(New Line(New Point, New Point(-newBoxWidth / 2, 0)))
+                newTopLeft.Displace(New Line(New Point, New Point(0, newBoxHeight / 2)))
 
-                l.Add(New UndoableChange(Subject:=FloorStamp, propertyname:=NameOf(FloorStamp.TopLeft), newvalue:=newTopLeft, oldvalue:=FloorStamp.TopLeft))
-                l.Add(New UndoableChange(Subject:=FloorStamp, propertyname:=NameOf(FloorStamp.Scale), newvalue:=NewScale, oldvalue:=FloorStamp.Scale))
+                l.Add(New UndoableChange(dataObject:=FloorStamp, propertyname:=NameOf(FloorStamp.TopLeft), newvalue:=newTopLeft, oldvalue:=FloorStamp.TopLeft))
+                l.Add(New UndoableChange(dataObject:=FloorStamp, propertyname:=NameOf(FloorStamp.Scale), newvalue:=NewScale, oldvalue:=FloorStamp.Scale))
             Else
                 Dim nValue As New Point(FloorStamp.TopLeft)
-                nValue.Displace(ln:=New Line(FromPoint, CurrentPoint))
-                l.Add(New UndoableChange(Subject:=FloorStamp, propertyname:=NameOf(FloorStamp.TopLeft), newvalue:=nValue, oldvalue:=FloorStamp.TopLeft))
+                nValue.Displace(New Line(FromPoint, CurrentPoint))
+                l.Add(New UndoableChange(dataObject:=FloorStamp, propertyname:=NameOf(FloorStamp.TopLeft), newvalue:=nValue, oldvalue:=FloorStamp.TopLeft))
             End If
 
             Return l
@@ -291,10 +291,10 @@ Namespace Tools
                         pde = cabl.Pinakas
                         currcir = cabl.Circuit
                     End If
-                    l.Add(New UndoableChange(Subject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=pde))
+                    l.Add(New UndoableChange(dataObject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=pde))
                     ' A circuit belongs to one panel, so changing the panel also clears the
                     ' circuit in the same undoable step.
-                    l.Add(New UndoableChange(Subject:=obj, propertyName:="Circuit", newvalue:=Nothing, oldvalue:=currcir))
+                    l.Add(New UndoableChange(dataObject:=obj, propertyName:="Circuit", newvalue:=Nothing, oldvalue:=currcir))
 
                     'change circuit properties
                     If propGrid.Properties.ContainsKey("Circuit") Then
@@ -326,17 +326,17 @@ Namespace Tools
                         Dim cabl = CType(obj, CableLine)
                         currcir = cabl.Circuit
                     End If
-                    l.Add(New UndoableChange(Subject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=currcir))
+                    l.Add(New UndoableChange(dataObject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=currcir))
                     Exit Select
                 Case "inverter"
                     Dim i As Inverter = Nothing
                     ' On a non-inverter element the old value is recorded as Nothing.
                     If TypeOf obj Is Inverter_Symbol Then i = CType(obj, Inverter_Symbol).Inverter
-                    l.Add(New UndoableChange(Subject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=i))
+                    l.Add(New UndoableChange(dataObject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=i))
                 Case "battery"
                     Dim i As Battery = Nothing
                     If TypeOf obj Is Battery_Symbol Then i = CType(obj, Battery_Symbol).Battery
-                    l.Add(New UndoableChange(Subject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=i))
+                    l.Add(New UndoableChange(dataObject:=obj, propertyname:=propertyName, newvalue:=NewValue, oldvalue:=i))
             End Select
             Return l
         End Function

@@ -231,7 +231,7 @@ Public Class AshraeLegacyFunctions
                 Dim heatGainShad As Double
 
                 heatGainUnshad = SHGFi
-                heatGainShad = room.Project.Location.GetSHGFMinOfMonthAndSolarTime(month, Te_Solar, Units.Power.BTU_ft2_h)
+                heatGainShad = room.Project.Location.GetSHGFMinOfMonthAndSolarTime(month, Te_Solar, Units.Power.kWPerM2)
                 Dim shadingSystemCoefficient As Double = window.ShadingCoefficient
 
                 ' Example: area 2, shading coefficient 0.8, SHGF 200, minimum 30, 40 % shaded

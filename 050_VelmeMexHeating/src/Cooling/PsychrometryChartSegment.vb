@@ -35,16 +35,16 @@ Namespace Cooling
         ''' All numeric values default to 0, so a segment built with the default constructor reads
         ''' as 0 everywhere, not as missing.
         ''' </summary>
-        Protected _TDBulb As New TDoubleU(0, CInt(UnitQuantity.Temperature), "TDBulb")
-        Protected _TWBulb As New TDoubleU(0, CInt(UnitQuantity.Temperature), "TWBulb")
-        Protected _RHumidity As New TDoubleU(0, CInt(UnitQuantity.Humidity), "RH") 'Relative Humidity
-        Protected _W As New TDoubleU(0, CInt(UnitQuantity.HumidityRatio), "W")  'Humidity Ratio (Humidity Ratio measures the actual amount of water) as a percentage
-        Protected _Enthalpy As New TDoubleU(0, CInt(UnitQuantity.Enthalpy), "H")  'Enthalpy
+        Protected _TDBulb As New TDoubleU(0, CInt(Units.Temperature.CelsiusDegrees), "TDBulb")
+        Protected _TWBulb As New TDoubleU(0, CInt(Units.Temperature.CelsiusDegrees), "TWBulb")
+        Protected _RHumidity As New TDoubleU(0, CInt(Units.PerCent.Percent), "RH") 'Relative Humidity
+        Protected _W As New TDoubleU(0, CInt(Units.AirAbsoluteHumidity.g_per_kg), "W")  'Humidity Ratio (Humidity Ratio measures the actual amount of water) as a percentage
+        Protected _Enthalpy As New TDoubleU(0, CInt(Units.Enthalpy.kj_per_kg), "H")  'Enthalpy
         ''' <summary>
         ''' The extra "N2" argument gives ΔT a two-decimal number format that the other values don't
         ''' get.
         ''' </summary>
-        Protected _DT As New TDoubleU(0, CInt(UnitQuantity.Temperature), "ΔT", "N2") 'Temperature Difference (The differences between WBT and DBT, between two successive intervals)
+        Protected _DT As New TDoubleU(0, CInt(Units.TemperatureDifference.CelsiusDegrees), "ΔT", "N2") 'Temperature Difference (The differences between WBT and DBT, between two successive intervals)
 
 #End Region
 

@@ -57,11 +57,11 @@ Namespace Products
             ' 12.0 in the current length unit.
             _BladesPitch = New DataTypes.TDoubleU(12.0, VelmeMex.Units.Categories.Dimensions, "S", "N1")
             _BorderWidth = New DataTypes.TDoubleU(32.0, VelmeMex.Units.Categories.Dimensions, "Fr", "N1")
-            _PlenumColor = New TColor(Color.Gray, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")
-            _BladeColor = New TColor(Color.BlueViolet, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")
-            _FrameColor = New TColor(System.Drawing.Color.Blue, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")
-            _DumperColor = New TColor(Color.CadetBlue, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")
-            _SpigotColor = New TColor(Color.Green, WaifSpecialCategoryEnumCategoryName:="Cat_3DModelColors")
+            _PlenumColor = New TColor(Color.Gray, Category:="Cat_3DModelColors")
+            _BladeColor = New TColor(Color.BlueViolet, Category:="Cat_3DModelColors")
+            _FrameColor = New TColor(System.Drawing.Color.Blue, Category:="Cat_3DModelColors")
+            _DumperColor = New TColor(Color.CadetBlue, Category:="Cat_3DModelColors")
+            _SpigotColor = New TColor(Color.Green, Category:="Cat_3DModelColors")
         End Sub
 
         Public Property Graph As AirDiffuserTableGraphInfo

@@ -263,7 +263,7 @@ Public Class HeatEmitterSketcher
                         ' of the building settings.
                         If myBoilerToP.Pipe = Nothing Then
                             If CPort.ConnectionType = ConnectionPort.ConnectionTypes.ChilledWater Then
-                                mySketch.Figures.AddRange(CPort.GetArrow3DFigures(document, UnitsUtil.eLengthUnits.Milimeters, 18, Nothing))
+                                mySketch.Figures.AddRange(CPort.GetArrow3DFigures(document, Units.Length.mm, 18, Nothing))
                             End If
                         End If
                     End If

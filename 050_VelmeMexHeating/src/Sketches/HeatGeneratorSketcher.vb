@@ -80,7 +80,7 @@ Namespace Sketches
                 If TypeOf hGen Is Elements.HeatPump Then
                     Dim hpump As Elements.HeatPump = DirectCast(hGen, Elements.HeatPump)
                     If hpump.ModelTable.HeatPumpType = Heating.Products.HeatPumpTypes.Split Then
-                        Dim attachedIndoorUnit = hpump.Model.GetInDoorUnit2DFigures(document, Layers.Light, selected, sketchType)
+                        Dim attachedIndoorUnit = hpump.Model.GetInDoorUnit2DFigures(document, 801, selected, sketchType)
                         attachedIndoorUnit.ForEach(Sub(f) f.Transformby(hpump.ElementMatrixIndoorUnit(True)))
                         sketch2D.Figures.AddRange(attachedIndoorUnit)
                     End If
@@ -193,8 +193,8 @@ Namespace Sketches
             Dim models2d = New Dictionary(Of Type, Func(Of List(Of VectorDraw.Professional.vdPrimaries.vdFigure))) From
                 {
                     {GetType(Heating.Products.HeatPumpModel), Function() DirectCast(model, Heating.Products.HeatPumpModel).GetOutDoorUnit2DFigures(document, selected, sketchType)},
-                    {GetType(Heating.Products.HeatBoilerModel), Function() DirectCast(model, Heating.Products.HeatBoilerModel).GetModel2DFigures(document, Layers.Light, selected, sketchType)},
-                    {GetType(CrossDomain.Products.GasBoilerModel), Function() DirectCast(model, CrossDomain.Products.GasBoilerModel).GetModel2DFigures(document, Layers.Light, selected, sketchType)}
+                    {GetType(Heating.Products.HeatBoilerModel), Function() DirectCast(model, Heating.Products.HeatBoilerModel).GetModel2DFigures(document, 801, selected, sketchType)},
+                    {GetType(CrossDomain.Products.GasBoilerModel), Function() DirectCast(model, CrossDomain.Products.GasBoilerModel).GetModel2DFigures(document, 801, selected, sketchType)}
                 }
             Return models2d(model.GetType()).Invoke()
         End Function
@@ -238,9 +238,9 @@ Namespace Sketches
             Dim penColor As System.Drawing.Color = GetProperColor3D(selected)
             Dim models3d = New Dictionary(Of Type, Func(Of List(Of VectorDraw.Professional.vdPrimaries.vdFigure))) From
                 {
-                    {GetType(Heating.Products.HeatPumpModel), Function() DirectCast(model, Heating.Products.HeatPumpModel).GetOutDoorUnit3DFigures(document, penColor, Layers.Light, viewType, curveResolution, lAssemblyView)},
-                    {GetType(CrossDomain.Products.GasBoilerModel), Function() DirectCast(model, CrossDomain.Products.GasBoilerModel).GetModel3DFigures(document, penColor, Layers.Light, viewType, curveResolution, lAssemblyView)},
-                    {GetType(Heating.Products.HeatBoilerModel), Function() DirectCast(model, Heating.Products.HeatBoilerModel).GetModel3DFigures(document, penColor, Layers.Light, viewType, curveResolution, lAssemblyView)}
+                    {GetType(Heating.Products.HeatPumpModel), Function() DirectCast(model, Heating.Products.HeatPumpModel).GetOutDoorUnit3DFigures(document, penColor, 801, viewType, curveResolution, lAssemblyView)},
+                    {GetType(CrossDomain.Products.GasBoilerModel), Function() DirectCast(model, CrossDomain.Products.GasBoilerModel).GetModel3DFigures(document, penColor, 801, viewType, curveResolution, lAssemblyView)},
+                    {GetType(Heating.Products.HeatBoilerModel), Function() DirectCast(model, Heating.Products.HeatBoilerModel).GetModel3DFigures(document, penColor, 801, viewType, curveResolution, lAssemblyView)}
                 }
             ' Same exact-type lookup as the 2D map, with the same failures for unlisted or derived
             ' model types.
@@ -263,7 +263,7 @@ Namespace Sketches
             If TypeOf hGen Is Elements.HeatPump Then
                 Dim hpump As Elements.HeatPump = DirectCast(hGen, Elements.HeatPump)
                 If hpump.ModelTable.HeatPumpType = Heating.Products.HeatPumpTypes.Split Then
-                    Dim attachedIndoorUnit = hpump.Model.GetInDoorUnit3DFigures(document, penColor, Layers.Light, property1.ViewSettings.ViewType3D, property1.ViewSettings.CylinderResolution, lAssemblyView)
+                    Dim attachedIndoorUnit = hpump.Model.GetInDoorUnit3DFigures(document, penColor, 801, property1.ViewSettings.ViewType3D, property1.ViewSettings.CylinderResolution, lAssemblyView)
                     ' List.ForEach transforms each indoor figure in place before it is added.
                     attachedIndoorUnit.ForEach(Sub(f) f.Transformby(hpump.ElementMatrixIndoorUnit(False)))
                     sketch3d.Figures.AddRange(attachedIndoorUnit)

@@ -63,7 +63,7 @@ Namespace Sketches
                                         {_Strings.LocalizedString("Weight"), "", "", uom_weight}}
             Dim pMin As gPoint = New gPoint(0, 0)
 
-            Dim TableRadiatorsList As vdBlock = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("RadiatorsList"), Headers, ColsWidth, ColsMinWidth)
+            Dim TableRadiatorsList As vdBlock = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("RadiatorsList"), Headers, ColsWidth, ColsMinWidth, 4, 2)
             ' The header block takes its own name, apart from the outer "TableRadiatorsList"
             ' block.
             TableRadiatorsList.Name = "TableRadiatorsList_header"
@@ -430,7 +430,7 @@ Namespace Sketches
             ' Each section is added only when it has routes, so an empty category leaves no header
             ' in the block.
             If lstPR.Count > 0 Then
-                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeBranches"), Headers, ColsWidth, ColsMinWidth)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeBranches"), Headers, ColsWidth, ColsMinWidth, 4, 2)
                 table.Name = "TablePipeRoutesList_header1"
                 insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min
@@ -475,7 +475,7 @@ Namespace Sketches
 
             Dim lstLoopPR As Generic.List(Of Heating.Elements.PipeRoute) = GetProjectLoopPipeRoutes()
             If lstLoopPR.Count > 0 Then
-                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeLoops"), Headers, ColsWidth, ColsMinWidth)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfPipeLoops"), Headers, ColsWidth, ColsMinWidth, 4, 2)
                 table.Name = "TablePipeRoutesList_header2"
                 insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min
@@ -513,7 +513,7 @@ Namespace Sketches
             '******   GET UFH PIPEROUTES
             Dim lstUFHPR As Generic.List(Of Heating.Elements.PipeRoute) = GetProjectUFHPipeRoutes()
             If lstUFHPR.Count > 0 Then
-                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfUnderFloorCircuits"), Headers, ColsWidth, ColsMinWidth)
+                table = VelmeMex.Drawings.Blocks.GetTableBlock(document.vdDoc, _Strings.LocalizedString("ListOfUnderFloorCircuits"), Headers, ColsWidth, ColsMinWidth, 4, 2)
                 table.Name = "TablePipeRoutesList_header3"
                 insTable = VelmeMex.Drawings.Blocks.AddInsertIntoBlock(document.vdDoc, table, bl, pMin)
                 pMin = insTable.BoundingBox.Min

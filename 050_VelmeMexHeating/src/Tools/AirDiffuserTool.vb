@@ -336,18 +336,18 @@ Public Class AirDiffuserTool
             With proGrid.Properties("UNBOUND_ModelTable")
                 .Category = "Cat_Model"
                 .ButtonImage = Utils.GetImage("common\table.png")
-                .EditorType = EditorTypes.ButtonOnly
+                .EditorType = EditorTypes.Button
                 ' When no table is set, "-" is shown.
                 .UnboundValue = If(dif.ModelTable Is Nothing, "-", dif.ModelTable.Name)
             End With
             With proGrid.Properties("ModelURL")
                 .ButtonImage = Utils.GetImage("common\PDF.png")
-                .EditorType = EditorTypes.ButtonOnly
+                .EditorType = EditorTypes.Button
                 .AllowEdit = True
             End With
             With proGrid.Properties("ModelGSearch")
                 .ButtonImage = Utils.GetImage("common\firefox-go-blue16.png")
-                .EditorType = EditorTypes.ButtonOnly
+                .EditorType = EditorTypes.Button
                 .AllowEdit = True
             End With
             If proGrid.Properties.ContainsKey("Room") Then

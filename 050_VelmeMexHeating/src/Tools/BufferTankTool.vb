@@ -306,7 +306,7 @@ Namespace Tools
 
                 With proGrid.Properties("Flat")
                     .Category = "Cat_General"
-                    .EditorType = EditorTypes.DropDownList
+                    .EditorType = EditorTypes.Combobox
                     .ComboBoxItems.Clear()
                     .ComboBoxStyle = ComboBoxStyle.DropDownList
                     ' The "-" entry holds Nothing, so the tank can be left without a flat.
@@ -323,7 +323,7 @@ Namespace Tools
 
                 With proGrid.Properties("Model")
                     .Category = "Cat_Model"
-                    .EditorType = EditorTypes.DropDownList
+                    .EditorType = EditorTypes.Combobox
                     .ComboBoxItems.Clear()
                     If bf.ModelTable IsNot Nothing Then
                         .ComboBoxItems.AddRange(bf.ModelTable.Models.Select(Function(m) New XComboItem(m.Name, m)))
@@ -337,13 +337,13 @@ Namespace Tools
 
                 With proGrid.Properties("Point")
                     .Category = "Cat_Layout"
-                    .EditorType = EditorTypes.Details
+                    .EditorType = EditorTypes.SubObject
                     .AddSubProperties({"X", "Y"}, True)
                 End With
 
                 With proGrid.Properties("LegendPoint")
                     .Category = "Cat_LegendBox"
-                    .EditorType = EditorTypes.Details
+                    .EditorType = EditorTypes.SubObject
                     .AddSubProperties({"X", "Y"}, True)
                 End With
 
@@ -364,7 +364,7 @@ Namespace Tools
 
                 With proGrid.Properties("InletAccessoriesPort_a1")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Link
+                    .EditorType = EditorTypes.Button
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     ' Table and Model sub-rows are added only when the port already has
                     ' accessories to show.
@@ -375,7 +375,7 @@ Namespace Tools
 
                 With proGrid.Properties("OutletAccessoriesPort_a2")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Link
+                    .EditorType = EditorTypes.Button
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     If bf.OutletAccessoriesPort_a2.Count > 0 Then
                         .AddSubProperties({"Table", "Model"}, False)
@@ -384,7 +384,7 @@ Namespace Tools
 
                 With proGrid.Properties("OutletAccessoriesPort_b1")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Link
+                    .EditorType = EditorTypes.Button
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     If bf.OutletAccessoriesPort_b1.Count > 0 Then
                         .AddSubProperties({"Table", "Model"}, False)
@@ -393,7 +393,7 @@ Namespace Tools
 
                 With proGrid.Properties("InletAccessoriesPort_b2")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Link
+                    .EditorType = EditorTypes.Button
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     If bf.InletAccessoriesPort_b2.Count > 0 Then
                         .AddSubProperties({"Table", "Model"}, False)
@@ -404,7 +404,7 @@ Namespace Tools
                     If bf.OutletAccessoriesPort_b3.Count > 0 Then
                         With proGrid.Properties("OutletAccessoriesPort_b3")
                             .Category = "Cat_Accessories"
-                            .EditorType = EditorTypes.Link
+                            .EditorType = EditorTypes.Button
                             .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                             .AddSubProperties({"Table", "Model"}, False)
                         End With
@@ -412,7 +412,7 @@ Namespace Tools
                     If bf.InletAccessoriesPort_b4.Count > 0 Then
                         With proGrid.Properties("InletAccessoriesPort_b4")
                             .Category = "Cat_Accessories"
-                            .EditorType = EditorTypes.Link
+                            .EditorType = EditorTypes.Button
                             .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                             .AddSubProperties({"Table", "Model"}, False)
                         End With
@@ -450,7 +450,7 @@ Namespace Tools
             SetPropertyGridRow(proGrid, propertyName, name, descriptionForHelp, category, allowEdit)
 
             With proGrid.Properties(propertyName)
-                .EditorType = EditorTypes.DropDownList
+                .EditorType = EditorTypes.Combobox
                 .ComboBoxItems.Clear()
                 .ComboBoxStyle = ComboBoxStyle.DropDownList
                 ' A Nothing item and a "-" name are added in front, so index 0 always means "no

@@ -487,13 +487,13 @@ Namespace Tools
 				End With
 
 				With proGrid.Properties("Point")
-					.EditorType = EditorTypes.ExpandableButton
+					.EditorType = EditorTypes.SubObject
 					.Category = "Cat_Layout"
 					.AddSubProperties(New String() {"X", "Y"}, True, False)
 				End With
 
 				With proGrid.Properties("LegendPoint")
-					.EditorType = EditorTypes.ExpandableButton
+					.EditorType = EditorTypes.SubObject
 					.Category = "Cat_LegendBox"
 					.AddSubProperties(New String() {"X", "Y"}, True, False)
 				End With
@@ -502,7 +502,7 @@ Namespace Tools
 				' when present.
 				If proGrid.Properties.ContainsKey("IndoorPoint") Then
 					With proGrid.Properties("IndoorPoint")
-						.EditorType = EditorTypes.ExpandableButton
+						.EditorType = EditorTypes.SubObject
 						.Category = "Cat_LayoutIndoorUnit"
 						.AddSubProperties(New String() {"X", "Y"}, True, False)
 					End With
@@ -510,7 +510,7 @@ Namespace Tools
 
 				If proGrid.Properties.ContainsKey("IndoorLegendPoint") Then
 					With proGrid.Properties("IndoorLegendPoint")
-						.EditorType = EditorTypes.ExpandableButton
+						.EditorType = EditorTypes.SubObject
 						.Category = "Cat_LegendBoxIndoorUnit"
 						.AddSubProperties(New String() {"X", "Y"}, True, False)
 					End With

@@ -507,7 +507,7 @@ Public Class FloorHeatingTool
                         'Change LegendPoint
                         Dim oPoint As WindowsForms.PropertiesGrid.PropData
                         oPoint = proGrid.Properties("LegendPoint")
-                        oPoint.EditorType = WindowsForms.PropertiesGrid.EditorTypes.PointFields
+                        oPoint.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
                         oPoint.Category = "Cat_LegendBox"
                         oPoint.AddSubProperties({"X", "Y"}, , False)
                         oPoint = Nothing
@@ -517,7 +517,7 @@ Public Class FloorHeatingTool
                         'Change LegendPoint
                         Dim oPoint As WindowsForms.PropertiesGrid.PropData
                         oPoint = proGrid.Properties("LegendPoint")
-                        oPoint.EditorType = WindowsForms.PropertiesGrid.EditorTypes.PointFields
+                        oPoint.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
                         oPoint.Category = "Cat_LegendBox"
                         oPoint.AddSubProperties({"X", "Y"}, , False)
                         oPoint = Nothing

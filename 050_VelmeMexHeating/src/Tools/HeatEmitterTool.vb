@@ -712,7 +712,7 @@ Namespace Tools
 						proGrid.Properties("Dp_total").AllowEdit = False
 						proGrid.Properties("PD_without_valves").AllowEdit = False
 						proGrid.Properties("REDUCTION_FACTOR_PERCENT").ButtonImage = Imaging.Utils.GetImage("Common\binoculars_16.png")
-						proGrid.Properties("ConnectionSettings.InitialConnectionMode").EditorType = WindowsForms.PropertiesGrid.EditorTypes.EnumName
+						proGrid.Properties("ConnectionSettings.InitialConnectionMode").EditorType = WindowsForms.PropertiesGrid.EditorTypes.EnumComboBox
 						proGrid.Properties("ConnectionSettings.InitialConnectionMode").AllowEdit = False
 						proGrid.Properties("ConnectionSettings.ConnectionOption").EditorType = WindowsForms.PropertiesGrid.EditorTypes.Button
 						proGrid.Properties("ConnectionSettings.ConnectionOption").ButtonImage = Imaging.Utils.GetImage("Common\dots_16.png")
@@ -816,7 +816,7 @@ Namespace Tools
 						'Flat
 						With proGrid.Properties("Flat")
 							.Category = "Cat_General"
-							.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CombBox
+							.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Combobox
 							.ComboBoxStyle = ComboBoxStyle.DropDownList
 							.ComboBoxItems.Clear()
 							.ComboBoxItems.AddRange(From f As Architectural.Elements.Flat In ActiveProject.Building.Flats Select New WindowsForms.XComboItem(f.Name, f))
@@ -838,7 +838,7 @@ Namespace Tools
 				' offered.
 				If proGrid.Properties.ContainsKey("SpigotInletDiameter") Then
 					Dim prop2 As WindowsForms.PropertiesGrid.PropData = proGrid.Properties("SpigotInletDiameter")
-					prop2.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CombBox
+					prop2.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Combobox
 					prop2.ComboBoxStyle = ComboBoxStyle.DropDownList
 					prop2.ComboBoxItems.Clear()
 					
@@ -852,7 +852,7 @@ Namespace Tools
 				
 				If proGrid.Properties.ContainsKey("SpigotOutletDiameter") Then
 					Dim prop2 As WindowsForms.PropertiesGrid.PropData = proGrid.Properties("SpigotOutletDiameter")
-					prop2.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CombBox
+					prop2.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Combobox
 					prop2.ComboBoxStyle = ComboBoxStyle.DropDownList
 					prop2.ComboBoxItems.Clear()
 					
@@ -869,7 +869,7 @@ Namespace Tools
 				If proGrid.Properties.ContainsKey("Room") Then
 					With proGrid.Properties("Room")
 						.Category = "Cat_General"
-						.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CombBox
+						.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Combobox
 						.ComboBoxStyle = ComboBoxStyle.DropDownList
 						.ComboBoxItems.Clear()
 						.ComboBoxItems.Add(New VelmeMex.WindowsForms.XComboItem("-", Nothing))
@@ -890,7 +890,7 @@ Namespace Tools
 				
 				With proGrid.Properties("Model")
 					.Category = "Cat_Model"
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CombBox
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Combobox
 					.ComboBoxStyle = ComboBoxStyle.DropDownList
 					.ComboBoxItems.Clear()
 					If hel.ProductTable IsNot Nothing Then
@@ -903,13 +903,13 @@ Namespace Tools
 				End With
 				
 				With proGrid.Properties("Point")
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubProperty
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
 					.Category = "Cat_Layout"
 					.AddSubProperties("X", "Y")
 				End With
 				
 				With proGrid.Properties("LegendPoint")
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubProperty
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
 					.Category = "Cat_LegendBox"
 					.AddSubProperties("X", "Y")
 				End With
@@ -928,7 +928,7 @@ Namespace Tools
 				'Inlet Accessories
 				With proGrid.Properties("InletAccessories")
 					.Category = "Cat_Accessories"
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CollectionEditor
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Button
 					.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
 					' Table and Model sub-rows are added only when the list has entries.
 					If hel.InletAccessories.Count > 0 Then
@@ -938,7 +938,7 @@ Namespace Tools
 				'Outlet Accessories
 				With proGrid.Properties("OutletAccessories")
 					.Category = "Cat_Accessories"
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CollectionEditor
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Button
 					.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
 					If hel.OutletAccessories.Count > 0 Then
 						.AddSubProperties({"Table", "Model"}, False, False)

@@ -416,12 +416,12 @@ Namespace Tools
 
                             pg = proGrid.Properties("IndoorPoint")
                             pg.Category = "Cat_LayoutIndoorUnit"
-                            pg.EditorType = PropertiesGrid.EditorTypes.Pointer
+                            pg.EditorType = PropertiesGrid.EditorTypes.SubObject
                             pg.AddSubProperties(New String() {"X", "Y"})
                             pg = Nothing
                             pg = proGrid.Properties("IndoorLegendPoint")
                             pg.Category = "Cat_LegendBoxIndoorUnit"
-                            pg.EditorType = PropertiesGrid.EditorTypes.Pointer
+                            pg.EditorType = PropertiesGrid.EditorTypes.SubObject
                             pg.AddSubProperties(New String() {"X", "Y"})
                             pg = Nothing
                         Else
@@ -440,7 +440,7 @@ Namespace Tools
                         pg = proGrid.Properties("ModelSizingForm")
                         pg.Category = "Cat_Graphics"
                         pg.ButtonImage = Imaging.Utils.GetImage("common\table.png")
-                        pg.EditorType = PropertiesGrid.EditorTypes.ButtonText
+                        pg.EditorType = PropertiesGrid.EditorTypes.Button
                         pg.UnboundValue = "-"
                         pg = Nothing
 
@@ -471,7 +471,7 @@ Namespace Tools
                 pg = proGrid.Properties("UNBOUND_ModelTable")
                 pg.Category = "Cat_Model"
                 pg.ButtonImage = Imaging.Utils.GetImage("common\table.png")
-                pg.EditorType = PropertiesGrid.EditorTypes.ButtonText
+                pg.EditorType = PropertiesGrid.EditorTypes.Button
                 pg.UnboundValue = If(hg.ProductTable Is Nothing, "-", hg.ProductTable.Name)
                 pg = Nothing
 
@@ -507,19 +507,19 @@ Namespace Tools
 
                 pg = proGrid.Properties("Point")
                 pg.Category = "Cat_Layout"
-                pg.EditorType = PropertiesGrid.EditorTypes.Pointer
+                pg.EditorType = PropertiesGrid.EditorTypes.SubObject
                 pg.AddSubProperties(New String() {"X", "Y"})
                 pg = Nothing
 
                 pg = proGrid.Properties("LegendPoint")
                 pg.Category = "Cat_LegendBox"
-                pg.EditorType = PropertiesGrid.EditorTypes.Pointer
+                pg.EditorType = PropertiesGrid.EditorTypes.SubObject
                 pg.AddSubProperties(New String() {"X", "Y"})
                 pg = Nothing
 
                 pg = proGrid.Properties("InletAccessories")
                 pg.Category = "Cat_Accessories"
-                pg.EditorType = PropertiesGrid.EditorTypes.ButtonName
+                pg.EditorType = PropertiesGrid.EditorTypes.Button
                 pg.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
                 ' Table and Model sub-rows are shown only when at least one accessory exists.
                 If hg.InletAccessories.Count > 0 Then pg.AddSubProperties(New String() {"Table", "Model"}, False)
@@ -527,7 +527,7 @@ Namespace Tools
 
                 pg = proGrid.Properties("OutletAccessories")
                 pg.Category = "Cat_Accessories"
-                pg.EditorType = PropertiesGrid.EditorTypes.ButtonName
+                pg.EditorType = PropertiesGrid.EditorTypes.Button
                 pg.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
                 If hg.OutletAccessories.Count > 0 Then pg.AddSubProperties(New String() {"Table", "Model"}, False)
                 pg = Nothing
@@ -1049,8 +1049,8 @@ Namespace Tools
         ''' unchanged when no wall is close enough.
         ''' </summary>
         Private Function TestWallPoint(currentPoint As Architectural.Elements.aPoint) As Boolean
-            Dim WallTolerance As Double = Units.UnitConverter.Convert(0.3, Units.UnitConverter.LengthUnit.Meter, MyBuilding.LengthUnit)
-            Dim GeneratorDepth As Double = Units.UnitConverter.Convert(300, Units.UnitConverter.LengthUnit.Meter, MyBuilding.LengthUnit)
+            Dim WallTolerance As Double = Units.UnitConverter.Convert(0.3, Units.Length.meter, MyBuilding.LengthUnit)
+            Dim GeneratorDepth As Double = Units.UnitConverter.Convert(300, Units.Length.meter, MyBuilding.LengthUnit)
 
             ' The depth follows the generator type. For a heat pump it is the outdoor unit depth
             ' before the first click and the indoor unit depth after it, because the second click

@@ -282,26 +282,26 @@ Public Class HeatRecoveryVentilatorTool
             With proGrid.Properties("UNBOUND_ModelTable")
                 .Category = "Cat_Model"
                 .ButtonImage = GetImage("common\table.png")
-                .EditorType = EditorTypes.EditorTypeReadOnlyButton
+                .EditorType = EditorTypes.Button
                 ' "-" is shown when the element has no model table.
                 .UnboundValue = If(element.ModelTable IsNot Nothing, element.ModelTable.Name, "-")
             End With
 
             With proGrid.Properties("ModelURL")
                 .ButtonImage = GetImage("common\PDF.png")
-                .EditorType = EditorTypes.EditorTypeReadOnlyButton
+                .EditorType = EditorTypes.Button
                 .AllowEdit = True
             End With
 
             With proGrid.Properties("ModelGSearch")
                 .ButtonImage = GetImage("common\firefox-go-blue16.png")
-                .EditorType = EditorTypes.EditorTypeReadOnlyButton
+                .EditorType = EditorTypes.Button
                 .AllowEdit = True
             End With
 
             With proGrid.Properties("Model")
                 .Category = "Cat_Model"
-                .EditorType = EditorTypes.EditorTypeCombo
+                .EditorType = EditorTypes.Combobox
                 .ComboBoxStyle = ComboBoxStyle.DropDownList
                 .ComboBoxItems.Clear()
                 If element.ModelTable IsNot Nothing Then
@@ -312,13 +312,13 @@ Public Class HeatRecoveryVentilatorTool
 
             With proGrid.Properties("Point")
                 .Category = "Cat_Layout"
-                .EditorType = EditorTypes.EditorTypeExpandable
+                .EditorType = EditorTypes.SubObject
                 .AddSubProperties(New String() {"X", "Y"}, True, False)
             End With
 
             With proGrid.Properties("LegendPoint")
                 .Category = "Cat_LegendBox"
-                .EditorType = EditorTypes.EditorTypeExpandable
+                .EditorType = EditorTypes.SubObject
                 .AddSubProperties(New String() {"X", "Y"}, True, False)
             End With
 

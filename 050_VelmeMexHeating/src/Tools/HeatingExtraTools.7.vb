@@ -52,12 +52,12 @@ Partial Public Class HeatingExtraTools
             End With
         End If
         If pg.Properties.ContainsKey("Height") Then
-            pg.Properties("Height").EditorType = PropertiesGrid.EditorTypes.TextBox
+            pg.Properties("Height").EditorType = PropertiesGrid.EditorTypes.Text
             pg.Properties("Height").AllowEdit = True
             pg.Properties("Height").ButtonImage = Imaging.Utils.GetImage("common\refresh_16.png")
         End If
         If pg.Properties.ContainsKey("Volume") Then
-            pg.Properties("Volume").EditorType = PropertiesGrid.EditorTypes.TextBox
+            pg.Properties("Volume").EditorType = PropertiesGrid.EditorTypes.Text
             pg.Properties("Volume").AllowEdit = True
             pg.Properties("Volume").ButtonImage = Imaging.Utils.GetImage("common\refresh_16.png")
         End If
@@ -148,7 +148,7 @@ Partial Public Class HeatingExtraTools
             End With
 
             With pg.Properties("ArchRoom.TextPoint")
-                .EditorType = PropertiesGrid.EditorTypes.Vertex
+                .EditorType = PropertiesGrid.EditorTypes.SubObject
                 .Category = "Cat_Text"
                 .AddSubProperties({"X", "Y"}, True, False)
             End With
@@ -171,7 +171,7 @@ Partial Public Class HeatingExtraTools
             ' grids get it.
             pg.AddProperties({"ArchRoom.Polyline.Vertexes"}, True, False)
             With pg.Properties("ArchRoom.Polyline.Vertexes")
-                .EditorType = PropertiesGrid.EditorTypes.PolyPoints
+                .EditorType = PropertiesGrid.EditorTypes.ObjectList
                 .Name = _Strings.LocalizedString("Room_PGrid_Vertexes")
                 .Category = "Cat_Polyline"
                 .AddSubProperties({"X", "Y", "Z"}, False, False)

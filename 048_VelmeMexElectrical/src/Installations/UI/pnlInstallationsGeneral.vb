@@ -241,7 +241,7 @@ Public Class pnlInstallationsGeneral
                 Dim lPersonnelGroup As New RibbonGroup("Personnel", "Προσωπικό")
 
                 lPersonnelGroup.AddTool(New Button("AddPersonnel", "Προσθήκη", "Προσθήκη προσωπικού", "Common\worker_add32.png", "Common\worker_add32.png"))
-                lPersonnelGroup.AddTool(New Button("DeletePersonnel", "Διαγραφή", "", "Common\engineer_remove_16x16.png", "Common\workerdelete32.png", disabled:=True))
+                lPersonnelGroup.AddTool(New Button("DeletePersonnel", "Διαγραφή", "", "Common\engineer_remove_16x16.png", "Common\workerdelete32.png", Enabled:=False))
 
                 lPersonnelGroup.AddTool(New Button("AddPersonnelFromLibrary", "Εισαγωγή από βιβλιοθήκη", "Προσθήκη προσωπικού από την βιβλιοθήκη", "Common\workerlibrary32.png", "Common\workerlibrary32.png"))
 
@@ -251,7 +251,7 @@ Public Class pnlInstallationsGeneral
 
                 lMaterialsGroup.AddTool(New Button("AddMaterialsFromProject", "Αυτόματη εισαγωγή υλικών από την προμέτρηση του έργου", "", "Common\switch_add_from_project32.png", "Common\switch_add_from_project32.png"))
                 lMaterialsGroup.AddTool(New Button("AddMaterial", "Προσθήκη", "", "Common\switch_add32.png", "Common\switch_add32.png"))
-                lMaterialsGroup.AddTool(New Button("DeleteMaterial", "Διαγραφή", "", "Common\switch_delete32.png", "Common\switch_delete32.png", disabled:=True))
+                lMaterialsGroup.AddTool(New Button("DeleteMaterial", "Διαγραφή", "", "Common\switch_delete32.png", "Common\switch_delete32.png", Enabled:=False))
 
                 lMaterialsGroup.AddTool(New Button("AddMaterialsFromLibrary", "Εισαγωγή από βιβλιοθήκη", "Προσθήκη υλικών από την βιβλιοθήκη", "Electrical\MaterialLibrary.png", "Electrical\MaterialLibrary.png"))
 
