@@ -44,7 +44,7 @@ Imports VelmeMex.Serialization
         End Set
     End Property
 
-    Private _OpeningBridgeType As New TInteger(0, Nullable:=True)
+    Private _OpeningBridgeType As New TInteger(0)
     Public Property OpeningBridgeType As OpeningBridgeTypes
         Get
             Return _OpeningBridgeType.Value
@@ -54,7 +54,7 @@ Imports VelmeMex.Serialization
         End Set
     End Property
 
-    Private _SortNo As New TInteger(1, Nullable:=True)
+    Private _SortNo As New TInteger(1)
     Public Property SortNo As Integer
         Get
             Return _SortNo.Value

@@ -23,12 +23,12 @@ Public Class EN12831Settings : Implements ISerializable
                                                           Decimal.MinValue, Decimal.MaxValue, 1)
 
     Private _REHEAT_TIME_HOURS As _
-        TInteger = New TInteger(1, MinValue:=Decimal.MinValue, MaxValue:=Decimal.MaxValue, Increment:=1)
+        TInteger = New TInteger(1, Min:=Decimal.MinValue, Max:=Decimal.MaxValue, Increment:=1)
     Private _ReheatFactorMode As TInteger = New TInteger(0, , , Decimal.MinValue, Decimal.MaxValue, 1)
 
     Private _ReheatFactor_ByUser As _
-        TDouble = New TDouble(0, DefaultStringFormat:="N1",
-                              MinValue:=0, MaxValue:=Decimal.MaxValue, Increment:=1)
+        TDouble = New TDouble(0, Format:="N1",
+                              Min:=0, Max:=Decimal.MaxValue, Increment:=1)
 
     ''' <summary>
     ''' The raw index defaults to 3. Read it through TEMPERATURE_DROP_INDEX, which adjusts it to the
@@ -37,18 +37,17 @@ Public Class EN12831Settings : Implements ISerializable
     Private _TEMPERATURE_DROP_INDEX As _
         TInteger = New TInteger(3, , , Decimal.MinValue, Decimal.MaxValue, 1, "INTERNAL_TEMPERATURE_DROP")
 
-    Private _n50 As TDouble = New TDouble(6, DefaultStringFormat:="N1", MinValue:=Decimal.MinValue, MaxValue:=Decimal.MaxValue, Increment:=1,
-                                          UnitviewName:="DEFAULT_n50")
+    Private _n50 As TDouble = New TDouble(6, Format:="N1", Min:=Decimal.MinValue, Max:=Decimal.MaxValue, Increment:=1)
 
-    Private _GROUND_WATER_FLAG As TBoolean = New TBoolean(Labels:=BuiltinBooleanLabels.YesNo)
+    Private _GROUND_WATER_FLAG As TBoolean = New TBoolean(Format:="YesNo")
 
-    Private _ek As TDouble = New TDouble(1, defaultStringFormat:="N3", minValue:=Decimal.MinValue, maxValue:=Decimal.MaxValue,
-                                         increment:=1, unitviewName:="",
-                                         Description:="Correction factor for exposure 7.1.1 p14")
+    Private _ek As TDouble = New TDouble(1, Format:="N3", Min:=Decimal.MinValue, Max:=Decimal.MaxValue,
+                                         increment:=1,
+                                         Comments:="Correction factor for exposure 7.1.1 p14")
 
-    Private _el As TDouble = New TDouble(1, defaultStringFormat:="N3", minValue:=Decimal.MinValue, maxValue:=Decimal.MaxValue,
-                                         increment:=1, unitviewName:="",
-                                         Description:="Correction factor for exposure 7.1.1 p14")
+    Private _el As TDouble = New TDouble(1, Format:="N3", Min:=Decimal.MinValue, Max:=Decimal.MaxValue,
+                                         increment:=1,
+                                         Comments:="Correction factor for exposure 7.1.1 p14")
 
 
     Public Property guid As Guid Implements ISerializable.guid

@@ -125,7 +125,7 @@ Partial Public Class FloorHeatingSettings
     Private _COLOR_PERIGRAMA As TColor = New TColor(Color.Green, , , , , PropType.flColor)
     Private _COLOR_SUPPLY_LINE As TColor = New TColor(Color.Red, , , , , PropType.flColor)
     Private _COLOR_RETURN_LINE As TColor = New TColor(Color.Blue, , , , , PropType.flColor)
-    Private _DRAW_FILLET_FLAG As TBoolean = New TBoolean(True, Labels:=BuiltinBooleanLabels.YesNo)
+    Private _DRAW_FILLET_FLAG As TBoolean = New TBoolean(True, Format:="YesNo")
     ''' <summary>
     ''' Starts empty. Until it is filled, for example from PipeDNToPLineRad.GetDefaults, every pipe
     ''' gets the 0.05 fallback radius.
@@ -140,7 +140,7 @@ Partial Public Class FloorHeatingSettings
     ''' The line type scale defaults to 0.25 and is limited to 0 to 2 in steps of 0.01.
     ''' </summary>
     Private _PLINE_LTSCALE As TDouble = New TDouble( _
-        0.25, MinValue:=0, MaxValue:=2, Increment:=0.01)
+        0.25, Min:=0, Max:=2, Increment:=0.01)
     Private _ShowSlabTiles As TBoolean = New TBoolean(True)
     Private _ShowCircuits As TBoolean = New TBoolean(True)
     Private _Systems As _

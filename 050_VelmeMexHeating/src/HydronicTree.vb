@@ -436,13 +436,13 @@ Public Class HydronicTree
 			' for it. Buffer tanks, emitters and generators register only their first subnode.
 			If Not n.Payload.SubNodeConnectionPoints.TryGetValue(nodeEL, dummyPoint) Then Continue For
 			Dim fromPoint As gPoint = dummyPoint.TogPoint
-			Dim toPoint As gPoint = fromPoint.Polar(Angle._270DegreesInRadians, Dy_Between)
+			Dim toPoint As gPoint = fromPoint.Polar(Angle.DOWN, Dy_Between)
 			Dim TextPoint As gPoint
 			' Only a fitting with two or more drawn children gets elbowed branches: down by
 			' JunctionVerticalDistance, across to the child's X, then down. Everything else
 			' gets one straight vertical line of Dy_Between.
 			If TypeOf n.Payload.Element Is PipeFitting And numberOfJunctionFittings >= 2 Then
-				Dim verticalPoint As gPoint = fromPoint.Polar(Angle._270DegreesInRadians, Settings.JunctionVerticalDistance)	'*** OFFSET DOWN
+				Dim verticalPoint As gPoint = fromPoint.Polar(Angle.DOWN, Settings.JunctionVerticalDistance)	'*** OFFSET DOWN
 				Dim toPt As gPoint = New gPoint(nodeEL.Payload.TopConnectionPoint.X, verticalPoint.y)
 				Dim dy As Double = 0
 				' A V-valve collapses the first two polyline points onto fromPoint, so its
@@ -457,11 +457,11 @@ Public Class HydronicTree
 				End If
 				toPoint = New gPoint(toPt.x, fromPoint.y - Settings.VerticalPadding - dy)
 				Dim pline As vdPolyline = _Doc.CreatePline(True, PenColors.BrightBlue, 0.0, LayerZero, New gPoint() {fromPoint, verticalPoint, toPt, toPoint}, Polyline.ClosedFlagArgument.Open, False, Nothing, LineTypes.Continuous, 1, "")
-				TextPoint = toPt.Polar(Angle._270DegreesInRadians, H_Text2).Polar(Angle._0DegreesInRadians, H_Text2)
+				TextPoint = toPt.Polar(Angle.DOWN, H_Text2).Polar(Angle.RIGHT, H_Text2)
 				just2 = Professional.Constants.VdConstVerJust.VdTextVerBaseLine
 			Else
 				Dim vdl As vdLine = _Doc.CreateLine(True, penColor, 0.0, LayerZero, fromPoint, toPoint, LineTypes.Continuous)
-				TextPoint = vdl.getPointAtDist(vdl.Length / 2).Polar(Angle._0DegreesInRadians, H_Text2)
+				TextPoint = vdl.getPointAtDist(vdl.Length / 2).Polar(Angle.RIGHT, H_Text2)
 			End If
 			If nodeEL.Payload.ParentRoute Is Nothing Then
 				'*** POTPISOT
@@ -496,9 +496,9 @@ Public Class HydronicTree
 					' Pumps are stacked downward from the end of the branch line. Each one
 					' uses H_Element plus VerticalPadding, and toPoint moves below it so the
 					' next pump starts there.
-					Dim pumpCenter As gPoint = toPoint.Polar(Angle._270DegreesInRadians, H_Element / 2)
-					Dim pumpCenterDown As gPoint = toPoint.Polar(Angle._270DegreesInRadians, H_Element)
-					Dim pumpCenterDownDown As gPoint = pumpCenterDown.Polar(Angle._270DegreesInRadians, Settings.VerticalPadding)
+					Dim pumpCenter As gPoint = toPoint.Polar(Angle.DOWN, H_Element / 2)
+					Dim pumpCenterDown As gPoint = toPoint.Polar(Angle.DOWN, H_Element)
+					Dim pumpCenterDownDown As gPoint = pumpCenterDown.Polar(Angle.DOWN, Settings.VerticalPadding)
 					Dim tr As gPoint = pumpCenter.Polar((Angle.DToR(30.0, False)), H_Element / 2)
 					Dim tl As gPoint = pumpCenter.Polar((Angle.DToR(150.0, False)), H_Element / 2)
 					Dim bottom As gPoint = pumpCenter.Polar((Angle.DToR(270.0, False)), H_Element / 2)

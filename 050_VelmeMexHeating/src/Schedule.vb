@@ -223,7 +223,7 @@ Public Class Schedule
 				pl.Vertexes.Add(New Geometry.Vertex(i, val, 0, 0, VelmeMex.Drawings.Constants.Polytypes.PolyPolyline))
 				pl.Vertexes.Add(New Geometry.Vertex(i + 1, val, 0, 0, VelmeMex.Drawings.Constants.Polytypes.PolyPolyline))
 			Next
-			chrt.AddPolyline(pl, , Color.Red, Drawings.Constants.LineTypes.Continuous_24)
+			chrt.AddPolyline(pl, , Color.Red, Drawings.Constants.LineTypes.SOLID)
 		End If
 
 

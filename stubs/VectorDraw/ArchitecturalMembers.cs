@@ -135,8 +135,16 @@ namespace VectorDraw.Professional.vdObjects
     public class vdFileProperties
     {
         [Flags]
-        public enum PDFExportPropertiesFlags { None = 0, UseLineWeight = 1, UseTrueTypeFonts = 2, UseImageCompression = 4 }
+        public enum PDFExportPropertiesFlags
+        {
+            None = 0, UseLineWeight = 1, UseTrueTypeFonts = 2, UseImageCompression = 4,
+            FitPageOnExport = 8, SetColorToBlack = 16, ForceScreenFontsEmbedding = 32, ExportEntityData = 64,
+            ExportLayers = 128, ExportSolidFill = 256, PrintArea = 512, ObjectsWithWideLine = 1024,
+            modelSpace = 2048, paperSpace = 4096, ActiveLayout = 8192
+        }
         public PDFExportPropertiesFlags PDFExportProperties { get; set; }
+        /// <summary>The drawing's subject line, kept with the file (symbols keep "Name=Value" pairs here).</summary>
+        public string Subject { get; set; } = "";
     }
 
     public partial class vdDocument

@@ -172,6 +172,11 @@ namespace VectorDraw.Professional.vdObjects
         public Color Forground { get; set; } = Color.Black;
     }
 
+}
+
+namespace VectorDraw.Professional.vdPrimaries
+{
+    /// <summary>A named text style (font and height); the engine keeps it among the primaries.</summary>
     [Serializable]
     public class vdTextStyle : vdPrimary
     {
@@ -186,6 +191,10 @@ namespace VectorDraw.Professional.vdObjects
         public override string ToString() { return Name; }
     }
 
+}
+
+namespace VectorDraw.Professional.vdObjects
+{
     /// <summary>Text styles by name; a new set holds "Standard".</summary>
     [Serializable]
     public class vdTextStyles : vdNamedCollection<vdTextStyle>

@@ -65,7 +65,7 @@ namespace VectorDraw.Professional.vdFigures
     }
 
     [Serializable]
-    public class vdLine : vdCurve
+    public partial class vdLine : vdCurve
     {
         public vdLine() { }
         public vdLine(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }

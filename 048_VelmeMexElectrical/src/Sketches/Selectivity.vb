@@ -186,7 +186,7 @@ Public Class Selectivity
             End If
 
             ' The panel busbar is centred on the current point, 17.5 to each side.
-            busbarLeft = StartFrom.Polar(MathUtil.pi, BUSBAR_LENGTH / 2)
+            busbarLeft = StartFrom.Polar(VelmeMex.Math.Util.Pi, BUSBAR_LENGTH / 2)
             busbarRight = StartFrom.Polar(0, BUSBAR_LENGTH / 2)
             doc.CreatePline(True, Constants.LINE_COLOR, 1, "Curves", {busbarLeft, busbarRight})
             doc.CreateCircle(True, Constants.LINE_COLOR, 0, , StartFrom, 1, True)
@@ -209,7 +209,7 @@ Public Class Selectivity
                     ' A busbar fed from this panel gets a half-length bar, 8.75 each side, against
                     ' 17.5 each side for the panel's own bar.
                     If Material.ItemWithMaterials.GetType = GetType(Elements.BusBar) Then
-                        busbarLeft = StartFrom.Polar(MathUtil.pi, BUSBAR_LENGTH / 4)
+                        busbarLeft = StartFrom.Polar(VelmeMex.Math.Util.Pi, BUSBAR_LENGTH / 4)
                         busbarRight = StartFrom.Polar(0, BUSBAR_LENGTH / 4)
                         doc.CreatePline(True, Constants.LINE_COLOR, 1, "Curves", {busbarLeft, busbarRight})
                         doc.CreateCircle(True, Constants.LINE_COLOR, 0, , StartFrom, 1, True)
@@ -231,10 +231,10 @@ Public Class Selectivity
             ' The frame hangs from the current point upward. TotalLength is this panel's drawn
             ' height, e.g. 12 + 12 = 24 when both devices are missing, giving a 40 × 24 box with
             ' the label 25 above its bottom-left corner.
-            p1 = StartFrom.Polar(MathUtil.pi, RECTANGLE_WIDTH / 2)
+            p1 = StartFrom.Polar(VelmeMex.Math.Util.Pi, RECTANGLE_WIDTH / 2)
             doc.CreateRectangle(True, , Constants.LINE_COLOR, p1, RECTANGLE_WIDTH, TotalLength)
 
-            p1 = p1.Polar(MathUtil.pi / 2, TotalLength + 1)
+            p1 = p1.Polar(VelmeMex.Math.Util.Pi / 2, TotalLength + 1)
             doc.CreateText(True, "+" & p.ShortName, p1, SHORTNAME_TEXT_HEIGHT, 0,
                            Drawings.Constants.PenColors.Blue, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerBaseLine)
 

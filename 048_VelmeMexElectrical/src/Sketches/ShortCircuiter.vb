@@ -484,13 +484,13 @@ Namespace Sketches
             '==============================================================
             Dim LVConnection_rth As Double = 0
             Dim LVConnection_xth As Double = 0
-            ComplexNumbersProduct(LV1, LVs1, LV2, LVs2, LVConnection_rth, LVConnection_xth)
+            VelmeMex.Math.Util.ComplexNumbersProduct(LV1, LVs1, LV2, LVs2, LVConnection_rth, LVConnection_xth)
 
             Dim LVParallelImpendanceRth As Double = LV1 + LV2
             Dim LVParallelImpendanceXth As Double = LVs1 + LVs2
             Dim LVParallelImpendanceRthTotal As Double = 0
             Dim LVParallelImpendanceXthTotal As Double = 0
-            ComplexNumbersProduct(LVConnection_rth, LVConnection_xth, LVParallelImpendanceRth, LVParallelImpendanceXth, LVParallelImpendanceRthTotal, LVParallelImpendanceXthTotal)
+            VelmeMex.Math.Util.ComplexNumbersProduct(LVConnection_rth, LVConnection_xth, LVParallelImpendanceRth, LVParallelImpendanceXth, LVParallelImpendanceRthTotal, LVParallelImpendanceXthTotal)
 
             AddPlineToBlock(dc.Document, retBlock, Constants.LINE_COLOR, VdConstPlineFlag.PlFlagOPEN, 0, LVFeeder1_in, LVFeeder1_inP)
             AddPlineToBlock(dc.Document, retBlock, Constants.LINE_COLOR, VdConstPlineFlag.PlFlagOPEN, 0, LVFeeder2_in, LVFeeder2_inP)

@@ -462,8 +462,8 @@ Class CableLineTool
                 ' Pen width times 10 is converted to a line weight for the dialog. The chosen
                 ' weight divided by 1000 and rounded to three digits becomes the pen width.
                 ' Example: a selection of 25 gives 0.025.
-                Dim CurrentWeight As VectorDraw.Professional.Constants.VdConstLineWeight = GetVDLineWeight(_Project.ToolSettings.CableLinePenWidth * 10)
-                Dim pDlg = GetLineWeightDialog.Show(document, _vd, CurrentWeight)
+                Dim CurrentWeight As VectorDraw.Professional.Constants.VdConstLineWeight = vdUtil.Lines.GetVDLineWeight(_Project.ToolSettings.CableLinePenWidth * 10)
+                Dim pDlg = GetLineWeightDialog.Show(document, _vd, CurrentWeight, False)
                 If pDlg.DialogResult = DialogResult.OK Then
                     ' A negative selection leaves the setting unchanged.
                     If CInt(pDlg.finalSelected) >= 0 Then
@@ -475,7 +475,7 @@ Class CableLineTool
                 End If
             Case "cablelineselectstyle"
                 Dim CurrentLineType = _Project.ToolSettings.CableLineType
-                Dim pDlg = GetLineTypeDialog.Show(document, _vd, CurrentLineType)
+                Dim pDlg = VectorDraw.Professional.Dialogs.GetLineTypeDialog.Show(document, _vd, CurrentLineType)
                 If pDlg.DialogResult = DialogResult.OK Then
                     CurrentLineType = CStr(pDlg.finalSelected)
                     _Project.ToolSettings.CableLineType = CurrentLineType

@@ -34,6 +34,23 @@ Partial Public Class ElectricalTools
     Private _ToolProperties As New ToolProperties(LicensingUtils.Has3DModelerModule, {"ZoneTool", "ColumnTool", "BeamTool", "ThermalBridgeTool", "OverhangTool", "FinTool", "ObstacleTool"}, {"PredefinedViewArch", "PredefinedViewRoomSurfaces", "PredefinedViewRoomColorSurfaces", "GroupRoomsView", "ArchBeams", "ArchColumns", "ArchSlabs", "ArchRoofs", "ArchThermalBridges", "ArchObstacles", "ArchOverhangs"}, False, True)
     Private _ActionFigures As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
+    ''' <summary>
+    ''' Draws the library symbol held in _ActionFigures at the cursor while its insertion point is
+    ''' being picked. The figures are moved to the cursor and only drawn, never added to the document.
+    ''' </summary>
+    Private Sub ActionDraw(ByVal sender As Object, ByVal action As Object, ByVal isHideMode As Boolean, ByRef cancel As Boolean)
+        If Not TypeOf action Is VectorDraw.Professional.Actions.ActionManager Then Exit Sub
+        Dim ActionManager As VectorDraw.Actions.BaseAction = CType(action, VectorDraw.Professional.Actions.ActionManager)
+        Dim pt As VectorDraw.Geometry.gPoint = ActionManager.OrthoPoint
+        Dim m As New VectorDraw.Geometry.Matrix
+        m.TranslateMatrix(pt.x, pt.y, pt.z)
+        For Each f As VectorDraw.Professional.vdPrimaries.vdFigure In _ActionFigures
+            Dim moved As VectorDraw.Professional.vdPrimaries.vdFigure = f.CloneFigure()
+            moved.Transformby(m)
+            moved.Draw(ActionManager.Render)
+        Next
+    End Sub
+
     Public Shared Function FormAttributeValues(Project As ElectricalProject, Optional Floor As Floor = Nothing, Optional AddBasicAttributes As Boolean = False) As Dictionary(Of String, String)
         ' Static, so the form strings load once, in the language active at the first call. A later
         ' language change is not picked up by this method.

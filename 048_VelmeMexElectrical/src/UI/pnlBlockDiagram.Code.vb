@@ -254,7 +254,7 @@ Partial Public Class pnlBlockDiagram
                 _Controls.Update("")
 
             Case Else
-                VDrawToolAction(cmd, _pnlDistribution.VdDocument)
+                Applications.WindowsForms.ToolsHandler.VDrawToolAction(cmd, _pnlDistribution.VdDocument)
         End Select
         Return True
     End Function
@@ -304,7 +304,7 @@ Partial Public Class pnlBlockDiagram
     Private Sub cmnuZoom_Click(sender As Object, e As EventArgs) Handles cmnuPan.Click, cmnuZoomWindow.Click, cmnuZoomOut.Click, cmnuZoomPrevious.Click, cmnuZoomIn.Click, cmnuZoomExtends.Click
         ' The tool key is the menu item's name without "cmnu", e.g. "ZoomIn".
         Dim ToolKey = DirectCast(sender, ToolStripMenuItem).Name.Replace("cmnu", "")
-        VDrawToolAction(ToolKey, _pnlDistribution.VdDocument)
+        Applications.WindowsForms.ToolsHandler.VDrawToolAction(ToolKey, _pnlDistribution.VdDocument)
     End Sub
 #End Region
 

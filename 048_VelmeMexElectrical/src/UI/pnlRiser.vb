@@ -293,7 +293,7 @@ Public Class pnlRiser
         HandleUndoRedo(cmd, arg)
 
       Case Else
-        VDrawToolAction(cmd, _pnlDistribution.VdDocument)
+        Applications.WindowsForms.ToolsHandler.VDrawToolAction(cmd, _pnlDistribution.VdDocument)
     End Select
 
     ' True is returned for every command, including those passed on to VDrawToolAction.
@@ -391,7 +391,7 @@ Public Class pnlRiser
     ' The tool key is the menu item's name without the "cmnu" prefix, so "cmnuZoomIn" becomes
     ' "ZoomIn". Renaming a menu item changes the key that VDrawToolAction receives.
     Dim ToolKey = DirectCast(sender, ToolStripMenuItem).Name.Replace("cmnu", "")
-    VDrawToolAction(ToolKey, _pnlDistribution.VdDocument)
+    Applications.WindowsForms.ToolsHandler.VDrawToolAction(ToolKey, _pnlDistribution.VdDocument)
   End Sub
 
   Public Event DataChanged(cmd As Command, sender As Object) Implements IDataChanger.DataChanged

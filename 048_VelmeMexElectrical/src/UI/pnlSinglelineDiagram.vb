@@ -210,7 +210,7 @@ Partial Public Class pnlSinglelineDiagram
             Case Else
                 ' Any other command, such as the zoom group's buttons, is passed to the VectorDraw
                 ' tool handler.
-                VDrawToolAction(cmd, VD)
+                Applications.WindowsForms.ToolsHandler.VDrawToolAction(cmd, VD)
         End Select
 
         ' This runs after every command so the page buttons and the page index caption follow

@@ -993,9 +993,9 @@ Public Class BufferTank
         Get
             Dim l As New List(Of aPoint)
 
-            l.Add(New aPoint(Me.Point, Me, aPoint.PointType.Table, -1, ""))
+            l.Add(New aPoint(Me.Point, Me, aPoint.PointType.SymbolCenterPoint, -1, ""))
             If Me.IsLegendVisible Then
-                l.Add(New aPoint(Me.LegendPoint, Me, aPoint.PointType.LegendGrip, -1, Nothing))
+                l.Add(New aPoint(Me.LegendPoint, Me, aPoint.PointType.Legend, -1, Nothing))
             End If
 
             Return l

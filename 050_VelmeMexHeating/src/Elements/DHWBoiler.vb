@@ -530,10 +530,10 @@ Public Class DHWBoiler
     Public Overrides ReadOnly Property Grips As List(Of aPoint)
         Get
             Dim result As New List(Of aPoint)
-            result.Add(New aPoint(Me.Point, Me, aPoint.PointType.Move, -1, ""))
+            result.Add(New aPoint(Me.Point, Me, aPoint.PointType.SymbolCenterPoint, -1, ""))
             ' The legend grip is offered only while the legend is visible, matching the bounding
             ' box.
-            If IsLegendVisible Then result.Add(New aPoint(Me.LegendPoint, Me, aPoint.PointType.LegendMove, -1, Nothing))
+            If IsLegendVisible Then result.Add(New aPoint(Me.LegendPoint, Me, aPoint.PointType.Legend, -1, Nothing))
             Return result
         End Get
     End Property

@@ -1084,7 +1084,7 @@ Namespace Elements
         Public Overrides ReadOnly Property Grips As List(Of aPoint)
             Get
                 Dim result As New List(Of aPoint)
-                result.Add(New aPoint(Me.Point , Me , aPoint.PointType.HVAC_P1 , -1 , ""))
+                result.Add(New aPoint(Me.Point , Me , aPoint.PointType.SymbolCenterPoint , -1 , ""))
                 If Me.IsLegendVisible Then
                     result.Add(New aPoint(Me.LegendPoint , Me , aPoint.PointType.LegendPoint , -1 , ""))
                 End If

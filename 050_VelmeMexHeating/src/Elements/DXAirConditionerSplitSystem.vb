@@ -586,9 +586,9 @@ Namespace Elements
                 Dim res = MyBase.Grips
                 ' The indoor unit grip is always present. The indoor legend grip exists only while
                 ' the legend is visible.
-                res.Add(New aPoint(Me.IndoorPoint, Me, aPoint.PointType.g_IndoorUnit, -1, "indoor"))
+                res.Add(New aPoint(Me.IndoorPoint, Me, aPoint.PointType.SymbolCenterPoint, -1, "indoor"))
                 If Me.IndoorLegendVisible Then
-                    res.Add(New aPoint(Me.IndoorLegendPoint, Me, aPoint.PointType.l_LegendText, -1, "indoor"))
+                    res.Add(New aPoint(Me.IndoorLegendPoint, Me, aPoint.PointType.Legend, -1, "indoor"))
 
                 End If
                 Return res

@@ -945,8 +945,8 @@ Namespace Elements
         Public Overrides ReadOnly Property Grips As List(Of aPoint)
             Get
                 Dim pts As New List(Of aPoint)
-                pts.Add(New aPoint(Point, Me, aPoint.PointType.Move, -1, ""))
-                If IsLegendVisible Then pts.Add(New aPoint(LegendPoint, Me, aPoint.PointType.LegendMove, -1, Nothing))
+                pts.Add(New aPoint(Point, Me, aPoint.PointType.SymbolCenterPoint, -1, ""))
+                If IsLegendVisible Then pts.Add(New aPoint(LegendPoint, Me, aPoint.PointType.Legend, -1, Nothing))
                 Return pts
             End Get
         End Property

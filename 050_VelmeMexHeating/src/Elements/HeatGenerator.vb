@@ -802,8 +802,8 @@ Namespace Elements
         Public Overrides ReadOnly Property Grips As List(Of aPoint)
             Get
                 Dim pts As New List(Of aPoint)
-                pts.Add(New aPoint(Point, Me, aPoint.PointType.BoxCenter))
-                If IsLegendVisible Then pts.Add(New aPoint(LegendPoint, Me, aPoint.PointType.Leg))
+                pts.Add(New aPoint(Point, Me, aPoint.PointType.SymbolCenterPoint))
+                If IsLegendVisible Then pts.Add(New aPoint(LegendPoint, Me, aPoint.PointType.Legend))
                 Return pts
             End Get
         End Property

@@ -234,8 +234,8 @@ Namespace Elements
                 If ConnectionPortOutlet Is Nothing OrElse ConnectionPortInlet Is Nothing Then Return New TSystem.Tuple(Of aPoint, aPoint)(Nothing, Nothing)
 
                 ' The outlet uses the end of its connection vector and the inlet uses the start.
-                Dim indoorOutlet As New aPoint(ConnectionPortOutlet.GetConnectionVector(0.0).ToPoint, Me, aPoint.PointType.ConnectionPort, -1, "heatgen_water_out")
-                Dim indoorInlet As New aPoint(ConnectionPortInlet.GetConnectionVector(0.0).FromPoint, Me, aPoint.PointType.ConnectionPort, -1, "heatgen_water_in")
+                Dim indoorOutlet As New aPoint(ConnectionPortOutlet.GetConnectionVector(0.0).ToPoint, Me, aPoint.PointType.ConnectionPoint, -1, "heatgen_water_out")
+                Dim indoorInlet As New aPoint(ConnectionPortInlet.GetConnectionVector(0.0).FromPoint, Me, aPoint.PointType.ConnectionPoint, -1, "heatgen_water_in")
 
                 Return New TSystem.Tuple(Of aPoint, aPoint)(indoorOutlet, indoorInlet)
             End Get
@@ -499,8 +499,8 @@ Namespace Elements
                 ' Indoor grips exist only for split units. Both grips carry the name "indoor" and
                 ' differ by PointType.
                 If Me.ModelTable.HeatPumpType = HeatPumpTypes.Split Then
-                    gripList.Add(New aPoint(Me.IndoorPoint, Me, aPoint.PointType.IndoorUnit, -1, "indoor"))
-                    If Me.IndoorLegendVisible Then gripList.Add(New aPoint(Me.IndoorLegendPoint, Me, aPoint.PointType.Label, -1, "indoor"))
+                    gripList.Add(New aPoint(Me.IndoorPoint, Me, aPoint.PointType.SymbolCenterPoint, -1, "indoor"))
+                    If Me.IndoorLegendVisible Then gripList.Add(New aPoint(Me.IndoorLegendPoint, Me, aPoint.PointType.Legend, -1, "indoor"))
                 End If
                 Return gripList
             End Get

@@ -37,6 +37,51 @@ Namespace Elements
         End Enum
 
         Private _legendType As New TInteger(0, "", "")
+        Private _TextHeight As New TDouble(0.2, , "N3", 0.001, 100, 0.01, , , True, "Cat_Text")
+        Private _Angle As New TDouble(0, , "N1", -360, 360, 1, , , True, "Cat_Layout")
+        ''' <summary>
+        ''' The RoomCoverageRate table, compressed Base64 (see HeatCoolCoverageLegend). It is kept
+        ''' with the legend and refreshed after a calculation.
+        ''' </summary>
+        Private _CachedContents As New TString("", True)
+
+        ''' <summary>
+        ''' Text height of the legend's table, before the legend's scale.
+        ''' </summary>
+        Public Property TextHeight As Double
+            Get
+                Return _TextHeight.Value
+            End Get
+            Set(value As Double)
+                _TextHeight.Value = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Rotation of the legend about its top-left point, in degrees.
+        ''' </summary>
+        Public Property Angle As Double
+            Get
+                Return _Angle.Value
+            End Get
+            Set(value As Double)
+                _Angle.Value = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Pen colour of the unselected legend. Black, the default, follows the view's foreground.
+        ''' </summary>
+        Public Property Color As System.Drawing.Color = System.Drawing.Color.Black
+
+        Public Property CachedContents As String
+            Get
+                Return _CachedContents.Value
+            End Get
+            Set(value As String)
+                _CachedContents.Value = value
+            End Set
+        End Property
 
         ''' <summary>
         ''' The type stays 0 here, which is UFHCircuitsPerRoom.

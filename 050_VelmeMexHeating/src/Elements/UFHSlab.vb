@@ -322,8 +322,8 @@ Public Class UFHSlab
         For Each L As Geometry.Line In PerimeterPline.LineSegments
             ' Two grips per segment: a vertex grip at FromPoint and a side grip at the midpoint
             ' that carries the segment as ExtraProperties.
-            _Grips.Add(New Architectural.Elements.aPoint(L.FromPoint, Me, Architectural.Elements.aPoint.PointType.UFHSlabVertex))
-            _Grips.Add(New Architectural.Elements.aPoint(L.MidPoint, Me, Architectural.Elements.aPoint.PointType.UFHSlabSide) With {.ExtraProperties = New Geometry.Line(L.FromPoint, L.ToPoint, "")})
+            _Grips.Add(New Architectural.Elements.aPoint(L.FromPoint, Me, Architectural.Elements.aPoint.PointType.SlabOuterPolylinePoint))
+            _Grips.Add(New Architectural.Elements.aPoint(L.MidPoint, Me, Architectural.Elements.aPoint.PointType.PolylineEdgePoint) With {.ExtraProperties = New Geometry.Line(L.FromPoint, L.ToPoint, "")})
         Next
         ' A new dictionary replaces the old one. Callers holding the previous TileUsages object
         ' keep counts from before this update.

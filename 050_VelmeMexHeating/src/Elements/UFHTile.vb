@@ -35,7 +35,7 @@ Namespace Elements
         ''' <summary>
         ''' Angle is limited to 0..360 degrees.
         ''' </summary>
-        Private _Angle As TDouble = New TDouble(0, "°", "N1", 0D, 360D, 1D, Catalog:="Cat_Layout")
+        Private _Angle As TDouble = New TDouble(0, "°", "N1", 0D, 360D, 1D, Category:="Cat_Layout")
 
         Private _NeedsUpdate As Boolean = False
         Private _CroppedTilePartsToDraw As New List(Of Polyline)
@@ -236,7 +236,7 @@ Namespace Elements
             Get
                 Dim cont As New List(Of aPoint)
                 ' The single grip is Pt without the Dx, Dy offset.
-                cont.Add(New aPoint(Pt, Slab, aPoint.PointType.UFHTile_Move))
+                cont.Add(New aPoint(Pt, Slab, aPoint.PointType.SymbolCenterPoint))
                 cont(cont.Count - 1).ExtraProperties = Me
                 Return cont
             End Get
@@ -562,7 +562,7 @@ Namespace Elements
         Public Function GetPerimeterFigures3D(ByVal Document As Document, ByVal elevation As Double,
                                               ByVal selected As Boolean) As List(Of vdFigure)
 
-            Dim viewType3D As ViewTypes3D = ViewTypes3D.Dynamics_3D_View
+            Dim viewType3D As ViewTypes3D = ViewTypes3D.Perspective
             If Slab IsNot Nothing Then viewType3D = Slab.Project.Building.ViewSettings.ViewType3D
             Dim cont As New List(Of vdFigure)
 
@@ -575,7 +575,7 @@ Namespace Elements
 
         Public Function GetFigures3D(ByVal Document As Document, ByVal elevation As Double, ByVal selected As Boolean) As List(Of vdFigure)
             'In cases that the View type is Top or section cases do not draw 3d figures because section elements do not consider z location
-            Dim viewType3D As ViewTypes3D = ViewTypes3D.Dynamics_3D_View
+            Dim viewType3D As ViewTypes3D = ViewTypes3D.Perspective
             If Slab IsNot Nothing Then viewType3D = Slab.Project.Building.ViewSettings.ViewType3D
 
             Dim cont As New List(Of vdFigure)

@@ -2257,7 +2257,7 @@ Namespace Elements
                 Dim List As List(Of aPoint) = New List(Of aPoint)
                 If PipeDefinition = PipeLineDefinitions.Auto Then
                     For Each p As Point In PerimeterPolyline.Vertexes
-                        List.Add(New aPoint(p, Me, aPoint.PointType.UnderfloorCircuitPerimeterPipeVertex))
+                        List.Add(New aPoint(p, Me, aPoint.PointType.PolylinePoint))
                     Next
                 Else
                     ' In freehand mode, each segment gets a vertex grip at its start and a
@@ -2265,16 +2265,16 @@ Namespace Elements
                     ' is added after the loop.
                     Dim Ind As Integer = 0
                     For Each l As Line In CircuitPolyline.LineSegments
-                        List.Add(New aPoint(l.FromPoint, Me, aPoint.PointType.UnderfloorCircuitPerimeterPipeVertex))
-                        Dim midGrip As New aPoint(l.MidPoint, Me, aPoint.PointType.MovePipeSeg)
+                        List.Add(New aPoint(l.FromPoint, Me, aPoint.PointType.PolylinePoint))
+                        Dim midGrip As New aPoint(l.MidPoint, Me, aPoint.PointType.PolylineEdgePoint)
                         midGrip.ExtraProperties = New Line(l.FromPoint, l.ToPoint)
                         List.Add(midGrip)
                         Ind += 1
                     Next
-                    List.Add(New aPoint(CircuitPolyline.Vertexes(Ind), Me, aPoint.PointType.UnderfloorCircuitPerimeterPipeVertex))
+                    List.Add(New aPoint(CircuitPolyline.Vertexes(Ind), Me, aPoint.PointType.PolylinePoint))
                 End If
                 If IsLegendVisible Then
-                    List.Add(New aPoint(LegendPoint, Me, aPoint.PointType.Move))
+                    List.Add(New aPoint(LegendPoint, Me, aPoint.PointType.Legend))
                 End If
 
                 List.Add(GetEntryPointGrip())
@@ -2286,7 +2286,7 @@ Namespace Elements
         Private Function GetEntryPointGrip() As aPoint
             ' This requires CircuitPolyline to have at least one vertex. The grip sits midway
             ' between its first and last vertex.
-            Return New aPoint(New Line(CircuitPolyline.Vertexes.First(), CircuitPolyline.Vertexes.Last()).MidPoint, Me, aPoint.PointType.MoveAlongXY)
+            Return New aPoint(New Line(CircuitPolyline.Vertexes.First(), CircuitPolyline.Vertexes.Last()).MidPoint, Me, aPoint.PointType.UnderfloorCircuitPipeEntryPoint)
         End Function
 
         ''' <summary>

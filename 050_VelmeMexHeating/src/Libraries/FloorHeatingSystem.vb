@@ -316,7 +316,7 @@ Namespace Libraries
                 _NameTurkish.Value = value
             End Set
         End Property
-        Private _COMMENTS As New TString("", SchemaName:="COMMENTS")
+        Private _COMMENTS As New TString("", OldFieldName:="COMMENTS")
         Public Property COMMENTS As String
             Get
                 Return _COMMENTS.Value
@@ -325,7 +325,7 @@ Namespace Libraries
                 _COMMENTS.Value = value
             End Set
         End Property
-        Private _IsCoolingSystem As New TBoolean(False, SchemaDescription:="YesNo")
+        Private _IsCoolingSystem As New TBoolean(False, Format:="YesNo")
         Public Property IsCoolingSystem As Boolean
             Get
                 Return _IsCoolingSystem.Value
@@ -337,7 +337,7 @@ Namespace Libraries
         ''' <summary>
         ''' The default of 1 is TypeAandC.
         ''' </summary>
-        Private _SystemType As New TInteger(1, DefaultValue:=1)
+        Private _SystemType As New TInteger(1)
         Public Enum FSystemType
             TypeAandC = 1
             TypeB = 2
@@ -373,7 +373,7 @@ Namespace Libraries
                 End If
             End Get
         End Property
-        Private _FLOOR_COVER_NAME As New TString("-", True, SchemaName:="FLOOR_COVER_NAME")
+        Private _FLOOR_COVER_NAME As New TString("-", True, OldFieldName:="FLOOR_COVER_NAME")
         Public Property FLOOR_COVER_NAME As String
             Get
                 Return _FLOOR_COVER_NAME.Value
@@ -681,7 +681,7 @@ Namespace Libraries
             Dim Thita_I__XAxisLabel As String = String.Format("{0} (ΔθH) [°C]", SimpleLocalization.L("Log temperature difference]", "Λογαριθμική διαφορική θερμοκρασία"))
             ' The axes are fixed at 0–40 K and 0–140 W/m². The clipping in the loop uses the same
             ' two limits, so change them together.
-            Dim mChart As New LineChart(ChartTitle, Xsize:=150, Ysize:=120, XAxisLabel:=Thita_I__XAxisLabel, MinX:=0, MaxX:=40, XAxisDecimals:=Decimals_X_Axis, FormatX:="N0", XAxisVisible:=True, YAxisLabel:=Q__YAxisLabel, MinY:=0, MaxY:=140, YAxisDecimals:=Decimals_Y_Axis, FormatY:="N0", YAxisVisible:=True)
+            Dim mChart As New LineChart(ChartTitle, AxesWidth:=150, AxesHeight:=120, sXAxisLabel:=Thita_I__XAxisLabel, nXMin:=0, nXMax:=40, nNrOfXAxisIndicators:=Decimals_X_Axis, sXAxisValuesNumberFormat:="N0", lShowXAxisLines:=True, sYAxisLabel:=Q__YAxisLabel, nYMin:=0, nYMax:=140, nNrOfYAxisIndicators:=Decimals_Y_Axis, sYAxisValuesNumberFormat:="N0", lShowYAxisLines:=True)
             '*************************************************
             Dim _currentVA = VA
             ' Captured before the loop because qH depends on VA, which the loop overwrites.
@@ -711,7 +711,7 @@ Namespace Libraries
                 '*********************************************
                 Dim lineColor = If(Abs(vaDefault - _currentVA) < 0.01, System.Drawing.Color.Green, System.Drawing.Color.Black)
                 Dim lineThickness = If(Abs(vaDefault - _currentVA) < 0.01, 0.3, 0.1)
-                mChart.AddPolyline(pl, String.Format("p={0:N1} cm", vaDefault * 100), lineColor, Drawings.Constants.LineTypes.DASHDOTL2, lineThickness)
+                mChart.AddPolyline(pl, String.Format("p={0:N1} cm", vaDefault * 100), lineColor, Drawings.Constants.LineTypes.DASHDOT2, lineThickness)
             Next
             ' Restores the caller's VA. Everything read after this line sees the original build-up
             ' again.
@@ -721,14 +721,14 @@ Namespace Libraries
             ' above 140 falls outside the plotted area.
             pl.Vertexes.Add(New Vertex(0, qA))
             pl.Vertexes.Add(New Vertex(40, qA))
-            mChart.AddPolyline(pl, "", System.Drawing.Color.Red, Drawings.Constants.LineTypes.DASHDOTL2, 0.3)
+            mChart.AddPolyline(pl, "", System.Drawing.Color.Red, Drawings.Constants.LineTypes.DASHDOT2, 0.3)
             mChart.Elements.Add(New Text(mChart, New Vertex(0, qA), String.Format("qA={0:N1} W/m²", qA), 2, System.Drawing.Color.Red, VdConstHorJust.VdTextHorLeft, CType(8, VdConstVerJust)))
             '***************************************************************************************
             Dim PointNewT = New Geometry.Point(D_THITA_H, _currentQh)
             Dim PointVertical = New Geometry.Point(0, _currentQh)
             Dim PointHorizontal = New Geometry.Point(D_THITA_H, 0)
-            mChart.AddMark(PointNewT, 1, Color.Green, Drawings.Constants.LineTypes.DASHDOTL2, 0, Drawings.Charts.Element.FillPatterns.FULL, Color.Green)
-            Dim PointWithAxisProjectionBolder = New Drawings.Charts.PointWithAxisProjection(mChart, PointNewT, 1, False, "xxx", Color.Green, Drawings.Charts.PointWithAxisProjection.PointShapes.X, Drawings.Constants.LineTypes.SOLID_THICK_RED, 0, Drawings.Charts.Element.FillPatterns.FULL)
+            mChart.AddMark(PointNewT, 1, Color.Green, Drawings.Constants.LineTypes.DASHDOT2, 0, Drawings.Charts.Element.FillPatterns.Solid, Color.Green)
+            Dim PointWithAxisProjectionBolder = New Drawings.Charts.PointWithAxisProjection(mChart, PointNewT, 1, False, "xxx", Color.Green, Drawings.Charts.PointWithAxisProjection.PointShapes.X, Drawings.Constants.LineTypes.SOLID, 0, Drawings.Charts.Element.FillPatterns.Solid)
             mChart.Elements.Add(PointWithAxisProjectionBolder)
             mChart.Elements.Add(New Drawings.Charts.Text(mChart, PointVertical, String.Format("qH={0:N1} W/m²", _currentQh), 2, System.Drawing.Color.Green, VdConstHorJust.VdTextHorLeft, CType(8, VdConstVerJust)))
             mChart.Elements.Add(New Drawings.Charts.Text(mChart, PointHorizontal, String.Format("{0:N1} °C", D_THITA_H), 2, System.Drawing.Color.Green, VdConstHorJust.VdTextHorLeft, CType(8, VdConstVerJust)))
@@ -1243,7 +1243,7 @@ Namespace Libraries
                 _PassThroughPipeHeatOutput.Value = value
             End Set
         End Property
-        Private _SetPipeHeatOutputPerformance As New TBoolean(True, SchemaDescription:="YesNo")
+        Private _SetPipeHeatOutputPerformance As New TBoolean(True, Format:="YesNo")
         Public Property SetPipeHeatOutputPerformance As Boolean
             Get
                 Return _SetPipeHeatOutputPerformance.Value

@@ -333,9 +333,9 @@ Namespace Products
         Public ReadOnly Property ModelConnectionsVisibleProperties As List(Of String)
             Get
                 ' These are the same member names as ModelAirDiffuserPortVisibleProperties, but
-                ' taken from IConnectionPort instead of IAirDiffusersPort.
-                Return {NameOf(IConnectionPort.Side), NameOf(Node.X), NameOf(Node.Y), NameOf(Node.Z),
-                        NameOf(IConnectionPort.DNViewValue), NameOf(IConnectionPort.DNViewUnits)}.ToList
+                ' taken from the model's own connection list (ModelConnection).
+                Return {NameOf(VelmeMex.Piping.Products.ModelConnection.Side), NameOf(VelmeMex.Piping.Products.ModelConnection.X), NameOf(VelmeMex.Piping.Products.ModelConnection.Y), NameOf(VelmeMex.Piping.Products.ModelConnection.Z),
+                        NameOf(VelmeMex.Piping.Products.ModelConnection.DNViewValue), NameOf(VelmeMex.Piping.Products.ModelConnection.DNViewUnits)}.ToList
             End Get
         End Property
 
@@ -343,8 +343,8 @@ Namespace Products
             Get
                 Dim col As Dictionary(Of String, Color) = Grids.GetGridGroupColorDictionary
                 Dim l As New List(Of TSystem.Triple(Of String, String(), Color))
-                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupCoordinates", New String() {NameOf(IConnectionPort.Side), NameOf(Node.X), NameOf(Node.Y), NameOf(Node.Z)}, col("GridGroupCoordinates")))
-                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupSpigot", New String() {NameOf(IConnectionPort.DNViewValue), NameOf(IConnectionPort.DNViewUnits)}, col("GridGroupSpigot")))
+                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupCoordinates", New String() {NameOf(VelmeMex.Piping.Products.ModelConnection.Side), NameOf(VelmeMex.Piping.Products.ModelConnection.X), NameOf(VelmeMex.Piping.Products.ModelConnection.Y), NameOf(VelmeMex.Piping.Products.ModelConnection.Z)}, col("GridGroupCoordinates")))
+                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupSpigot", New String() {NameOf(VelmeMex.Piping.Products.ModelConnection.DNViewValue), NameOf(VelmeMex.Piping.Products.ModelConnection.DNViewUnits)}, col("GridGroupSpigot")))
                 Return l
             End Get
         End Property
@@ -370,8 +370,8 @@ Namespace Products
 
         Public ReadOnly Property ModelAirDiffuserPortVisibleProperties As List(Of String)
             Get
-                Return {NameOf(IAirDiffusersPort.Side), NameOf(Node.X), NameOf(Node.Y), NameOf(Node.Z),
-                        NameOf(IAirDiffusersPort.DNViewValue), NameOf(IAirDiffusersPort.DNViewUnits)}.ToList
+                Return {NameOf(VelmeMex.Piping.Products.ModelConnection.Side), NameOf(VelmeMex.Piping.Products.ModelConnection.X), NameOf(VelmeMex.Piping.Products.ModelConnection.Y), NameOf(VelmeMex.Piping.Products.ModelConnection.Z),
+                        NameOf(VelmeMex.Piping.Products.ModelConnection.DNViewValue), NameOf(VelmeMex.Piping.Products.ModelConnection.DNViewUnits)}.ToList
             End Get
         End Property
 

@@ -73,7 +73,7 @@ Namespace Products
                                                        Nothing, 0.0F, 2.5, 5.0, 3.0, True)
 
             For Each pl In Polylines
-                Elements.Add(New VelmeMex.Drawings.Charts.Polyline(Me, pl.Key, False, pl.Value, Nothing, LineTypes.DashDotDot, 0.0, VelmeMex.Drawings.Charts.Element.FillPatterns.None, Nothing, 255))
+                Elements.Add(New VelmeMex.Drawings.Charts.Polyline(Me, pl.Key, False, pl.Value, Nothing, LineTypes.DASHDOTDOT0, 0.0, VelmeMex.Drawings.Charts.Element.FillPatterns.None, Nothing, 255))
             Next
 
         End Sub

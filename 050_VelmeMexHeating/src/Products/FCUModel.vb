@@ -1191,7 +1191,7 @@ Public Class FCUModel
         ' and a bottom front sloping in from 0.7·D.
         Dim p1 = PlaneCenter.Polar(HALF_PI, H)
         Dim p2 = p1.Polar(0, D * 0.9)
-        Dim p3 = p2.Polar(0, D * 0.1).Polar(ONE_AND_HALF_PI, D * 0.1)
+        Dim p3 = p2.Polar(0, D * 0.1).Polar(3 * System.Math.PI / 2, D * 0.1)
         Dim p12 = PlaneCenter.Polar(0, D * 0.7)
         Dim p13 = p12.Polar(0, D * 0.3).Polar(HALF_PI, D * 0.3)
 
@@ -1311,7 +1311,7 @@ Public Class FCUModel
         ' Profile with a 45° chamfer removing the upper-front half-depth corner. The top is 0.5·D
         ' deep, and the chamfer drops 0.5·D to the front face.
         Dim p2 = p1.Polar(0, D * 0.5)
-        Dim p3 = p2.Polar(0, D * 0.5).Polar(ONE_AND_HALF_PI, D * 0.5)
+        Dim p3 = p2.Polar(0, D * 0.5).Polar(3 * System.Math.PI / 2, D * 0.5)
         Dim p4 = PlaneCenter.Polar(0, D)
 
         Dim p18 As New Polyline({PlaneCenter, p1, p2, p3, p4}) With {.IsClosed = True}

@@ -394,10 +394,10 @@ Public Class HRVModel
 		models2d.Add(New Geometry.Polyline({arERightStart, arERightstartshortup, arERightstartshortdown}).ToVdPolyline(document, Color.Yellow, 0, Geometry.Polyline.ClosedFlagArgument.Open, Color.Yellow))
 
 		'--- DRAW RECTANGLE FOR LARGETR MODEL CONNECTION ---'
-		models2d.AddRange(ConnectionSpigotSAOutlet.GetSketch2D(document, 0.0175, 0.006, True, True, True))
-		models2d.AddRange(ConnectionSpigotRAInlet.GetSketch2D(document, 0.0175, 0.006, True, True, True))
-		models2d.AddRange(ConnectionSpigotOAInlet.GetSketch2D(document, 0.0175, 0.006, True, True, True))
-		models2d.AddRange(ConnectionSpigotEAOutlet.GetSketch2D(document, 0.0175, 0.006, True, True, True))
+		models2d.AddRange(ConnectionSpigotSAOutlet.GetSketch2D(document, 0.0175, 0.006, True, True, True, True))
+		models2d.AddRange(ConnectionSpigotRAInlet.GetSketch2D(document, 0.0175, 0.006, True, True, True, True))
+		models2d.AddRange(ConnectionSpigotOAInlet.GetSketch2D(document, 0.0175, 0.006, True, True, True, True))
+		models2d.AddRange(ConnectionSpigotEAOutlet.GetSketch2D(document, 0.0175, 0.006, True, True, True, True))
 
 		' This runs after every figure is added, so the ordering covers the text, arrows and
 		' spigots.

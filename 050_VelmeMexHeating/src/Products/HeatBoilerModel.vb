@@ -486,7 +486,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
         ' Surface and Wireframe have their own extrusion styles; every other render mode falls
         ' back to the last one.
         Select Case RenderMode
-            Case Drawings.ViewTypes3D.Surface
+            Case Drawings.ViewTypes3D.Surfaces
                 ExtrKind = CommonSketches.KapakiaStyles.Kapakizm
             Case Drawings.ViewTypes3D.Wireframe
                 ExtrKind = CommonSketches.KapakiaStyles.EksenKofteAsma

@@ -31,14 +31,14 @@ Namespace Products
 				' The map is rebuilt on each call. A group without an entry throws
 				' KeyNotFoundException rather than returning an empty name.
 				Dim categ As New Dictionary(Of HeatingCategoryGroup, String) From {
-					{HeatingCategoryGroup.RadiatorsAndEnergy, "Common\fancoilunit.png"},
-					{HeatingCategoryGroup.BoilersHeatpumps, "Common\wall_hung_boiler_16.png"},
-					{HeatingCategoryGroup.SplitSystems, "common\heatpump_split_16.png"},
-					{HeatingCategoryGroup.HydraulicEquipments, "Common\collector_16.png"},
-					{HeatingCategoryGroup.AirSystems, "Common\twin_pipe_16.png"},
-					{HeatingCategoryGroup.Air_Diffusers, "Common\air_diffusers.png"},
-					{HeatingCategoryGroup.DuctedAirConditioners, "Common\air_fan.png"},
-					{HeatingCategoryGroup.Radiant_Systems, "Common\UFHPlate_16.png"}
+					{HeatingCategoryGroup.HydronicHeatEmitters, "Common\fancoilunit.png"},
+					{HeatingCategoryGroup.HydronicHeatGenerators, "Common\wall_hung_boiler_16.png"},
+					{HeatingCategoryGroup.DirectExpansionAirConditioners, "common\heatpump_split_16.png"},
+					{HeatingCategoryGroup.BoilerRoom, "Common\collector_16.png"},
+					{HeatingCategoryGroup.Piping, "Common\twin_pipe_16.png"},
+					{HeatingCategoryGroup.AirDucts, "Common\air_diffusers.png"},
+					{HeatingCategoryGroup.DuctedUnits, "Common\air_fan.png"},
+					{HeatingCategoryGroup.UFHDryType, "Common\UFHPlate_16.png"}
 				}
 				Return categ(group)
 			End Get
@@ -53,28 +53,28 @@ Namespace Products
 				' and callers may modify the result. The five base groups are always present, in
 				' this order.
 				Dim newList = New List(Of HeatingCategoryGroup) From {
-					{HeatingCategoryGroup.RadiatorsAndEnergy},
-					{HeatingCategoryGroup.BoilersHeatpumps},
-					{HeatingCategoryGroup.SplitSystems},
-					{HeatingCategoryGroup.HydraulicEquipments},
-					{HeatingCategoryGroup.AirSystems}
+					{HeatingCategoryGroup.HydronicHeatEmitters},
+					{HeatingCategoryGroup.HydronicHeatGenerators},
+					{HeatingCategoryGroup.DirectExpansionAirConditioners},
+					{HeatingCategoryGroup.BoilerRoom},
+					{HeatingCategoryGroup.Piping}
 				}
 
 
 				' Licensed groups are appended after the base ones in a fixed order. For example,
-				' with only the UFH dry-type module, Radiant_Systems becomes the sixth item.
+				' with only the UFH dry-type module, UFHDryType becomes the sixth item.
 				If Licensing.Utils.HasDuctedFanCoilUnitsModule Then
-					newList.Add(HeatingCategoryGroup.Air_Diffusers)
+					newList.Add(HeatingCategoryGroup.AirDucts)
 
 				End If
 
 				If Licensing.Utils.HasDuctDesignerModule Then
-					newList.Add(HeatingCategoryGroup.DuctedAirConditioners)
+					newList.Add(HeatingCategoryGroup.DuctedUnits)
 
 				End If
 
 				If Licensing.Utils.HasUFHDryTypeModule Then
-					newList.Add(HeatingCategoryGroup.Radiant_Systems)
+					newList.Add(HeatingCategoryGroup.UFHDryType)
 				End If
 
 				Return newList
@@ -89,17 +89,17 @@ Namespace Products
 		Public Shared ReadOnly Property ProductCategoriesGroups As Dictionary(Of HeatingCategoryGroup, List(Of VelmeMex.Products.Categories))
 			Get
 				' This map holds every group whatever the licence; HeatingCategoriesGroups decides
-				' which groups are offered. AirDiffuser appears under both Air_Diffusers and
-				' DuctedAirConditioners.
+				' which groups are offered. AirDiffuser appears under both AirDucts and
+				' DuctedUnits.
 				Dim groups = New Dictionary(Of HeatingCategoryGroup, List(Of VelmeMex.Products.Categories)) From {
-					{HeatingCategoryGroup.RadiatorsAndEnergy, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Radiator, VelmeMex.Products.Categories.FCU, VelmeMex.Products.Categories.DHWBoiler}},
-					{HeatingCategoryGroup.BoilersHeatpumps, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.heat_pump_pool, VelmeMex.Products.Categories.Boiler, VelmeMex.Products.Categories.Gas_Boiler}},
-					{HeatingCategoryGroup.SplitSystems, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.DX_Air_Conditioner_Split_System, VelmeMex.Products.Categories.DX_Air_Conditioner_Out_Door_Units, VelmeMex.Products.Categories.DX_Air_Conditioner_In_Door_Units}},
-					{HeatingCategoryGroup.HydraulicEquipments, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Expansion_tank, VelmeMex.Products.Categories.well_pump, VelmeMex.Products.Categories.BufferTank, VelmeMex.Products.Categories.Manifold, VelmeMex.Products.Categories.Shunt_Manifold}},
-					{HeatingCategoryGroup.AirSystems, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Collector, VelmeMex.Products.Categories.PERT_Pipe, VelmeMex.Products.Categories.PVC_Pipe}},
-					{HeatingCategoryGroup.Air_Diffusers, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.measurement_grp_Polyethylene_pipe, VelmeMex.Products.Categories.AirDiffuser}},
-					{HeatingCategoryGroup.DuctedAirConditioners, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.diffuser_model_wfp_filter, VelmeMex.Products.Categories.AirDiffuser, VelmeMex.Products.Categories.HRV}},
-					{HeatingCategoryGroup.Radiant_Systems, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.UFHPlate}}
+					{HeatingCategoryGroup.HydronicHeatEmitters, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Radiator, VelmeMex.Products.Categories.FCU, VelmeMex.Products.Categories.DHWBoiler}},
+					{HeatingCategoryGroup.HydronicHeatGenerators, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.heat_pump_pool, VelmeMex.Products.Categories.Boiler, VelmeMex.Products.Categories.Gas_Boiler}},
+					{HeatingCategoryGroup.DirectExpansionAirConditioners, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.DX_Air_Conditioner_Split_System, VelmeMex.Products.Categories.DX_Air_Conditioner_Out_Door_Units, VelmeMex.Products.Categories.DX_Air_Conditioner_In_Door_Units}},
+					{HeatingCategoryGroup.BoilerRoom, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Expansion_tank, VelmeMex.Products.Categories.well_pump, VelmeMex.Products.Categories.BufferTank, VelmeMex.Products.Categories.Manifold, VelmeMex.Products.Categories.Shunt_Manifold}},
+					{HeatingCategoryGroup.Piping, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.Collector, VelmeMex.Products.Categories.PERT_Pipe, VelmeMex.Products.Categories.PVC_Pipe}},
+					{HeatingCategoryGroup.AirDucts, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.measurement_grp_Polyethylene_pipe, VelmeMex.Products.Categories.AirDiffuser}},
+					{HeatingCategoryGroup.DuctedUnits, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.diffuser_model_wfp_filter, VelmeMex.Products.Categories.AirDiffuser, VelmeMex.Products.Categories.HRV}},
+					{HeatingCategoryGroup.UFHDryType, New List(Of VelmeMex.Products.Categories) From {VelmeMex.Products.Categories.UFHPlate}}
 				}
 
 				Return groups

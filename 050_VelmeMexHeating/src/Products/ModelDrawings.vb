@@ -83,7 +83,7 @@ Public Class ModelDrawings
         Dim bmChart As New LineChart(label, 150R, 100R, xAxisLabel, min_Q, max_Q, xTicks, "N0", True, yAxisLabel, min_Y, max_Y, yTicks, "N1", True, Nothing, 0, 2.0R, 2.5, 2.5, 2.5, True)
         ' Each DiffuserCurveType that reaches this line needs an entry in ColorDictionary, or Item
         ' throws KeyNotFoundException.
-        bmChart.AddPolyline(polyline, "", ColorDictionary.Item(CType(curveType, DiffuserCurveType)), LineTypes.Default)
+        bmChart.AddPolyline(polyline, "", ColorDictionary.Item(CType(curveType, DiffuserCurveType)), LineTypes.SOLID)
         For Each vertex As Vertex In polyline.Vertexes
             Dim point As New Point(vertex.X, vertex.Y)
             bmChart.AddMark(point, 0.5, Nothing)
@@ -145,8 +145,8 @@ Public Class ModelDrawings
             label = String.Format("{0} (QC)", Applications.SimpleLocalization.L("Cooling Capacity", "Ψυκτική Απόδοση"))
         End If
 
-        chart.AddPolyline(polyline, label, Color, LineTypes.Default)
-        If DrawDonutOnVertexes Then pointlist.ForEach(Sub(p) chart.AddMark(p, 1, Color, LineTypes.Default, 0, FillPatterns.Solid))
+        chart.AddPolyline(polyline, label, Color, LineTypes.SOLID)
+        If DrawDonutOnVertexes Then pointlist.ForEach(Sub(p) chart.AddMark(p, 1, Color, LineTypes.SOLID, 0, FillPatterns.Solid))
 
     End Sub
 
@@ -156,8 +156,8 @@ Public Class ModelDrawings
         Dim pointlist As List(Of VelmeMex.Geometry.Point) = (From p In points Where p.PI > 0 Select New VelmeMex.Geometry.Point(p.Ta, p.PI)).ToList()
         Dim polyline As New VelmeMex.Geometry.Polyline(pointlist, False)
 
-        chart.AddPolyline(polyline, "Electric Power input (PI)", System.Drawing.Color.Green, LineTypes.Default)
-        If DrawDonutOnVertexes Then pointlist.ForEach(Sub(p) chart.AddMark(p, 1, System.Drawing.Color.Green, LineTypes.Default, 0, FillPatterns.Solid))
+        chart.AddPolyline(polyline, "Electric Power input (PI)", System.Drawing.Color.Green, LineTypes.SOLID)
+        If DrawDonutOnVertexes Then pointlist.ForEach(Sub(p) chart.AddMark(p, 1, System.Drawing.Color.Green, LineTypes.SOLID, 0, FillPatterns.Solid))
 
     End Sub
 

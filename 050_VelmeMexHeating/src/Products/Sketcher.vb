@@ -21,13 +21,13 @@ Namespace Products
             Dim CBF1 As New Polyline
             Dim CBF2 As New Polyline
             Dim pl70 As Polyline = GetFilletedPolylineOutDoorUnit(Point.Zero, H1, W1, D1, 0, CBF1, CBF2)
-            ' E3DModelControl and any other mode keep Cube.
+            ' Solid and any other mode keep Cube.
             Dim KapakiaStyle As VelmeMex.Drawings.CommonSketches.KapakiaStyles = KapakiaStyles.Faces
             Select Case RenderMode
-                Case ViewTypes3D.E3DModel
+                Case ViewTypes3D.Render
                     KapakiaStyle = KapakiaStyles.No
-                Case ViewTypes3D.E3DWireFrame
-                    KapakiaStyle = KapakiaStyles.CubeNoTop
+                Case ViewTypes3D.Wireframe
+                    KapakiaStyle = KapakiaStyles.EmptyPolylines
             End Select
             pl70.EnsureAntiClockwise()
             l.AddRange(GetExtruded3DPolyline(Document, pl70, H1, pColor, KapakiaStyle))
@@ -76,10 +76,10 @@ Namespace Products
             Dim QuadeP05 As Point = pl70.Vertexes.Item(5)
             Dim KapakiaStyle As VelmeMex.Drawings.CommonSketches.KapakiaStyles = KapakiaStyles.Faces
             Select Case RenderMode
-                Case ViewTypes3D.E3DModel
+                Case ViewTypes3D.Render
                     KapakiaStyle = KapakiaStyles.No
-                Case ViewTypes3D.E3DWireFrame
-                    KapakiaStyle = KapakiaStyles.CubeNoTop
+                Case ViewTypes3D.Wireframe
+                    KapakiaStyle = KapakiaStyles.EmptyPolylines
             End Select
             pl70.EnsureAntiClockwise()
             l.AddRange(GetExtruded3DPolyline(Document, pl70, H1, pColor, KapakiaStyle))
@@ -133,16 +133,16 @@ Namespace Products
         Public Function GetFanCircle3DFigures(Document As vdDocument, Diameter As Double, RenderMode As VelmeMex.Drawings.ViewTypes3D, Optional mat As VectorDraw.Geometry.Matrix = Nothing) As List(Of vdFigure)
             Dim l As New List(Of vdFigure)
             Select Case RenderMode
-                Case ViewTypes3D.E3DModel
+                Case ViewTypes3D.Render
                     Dim c1 As New vdCircle(Document, New VectorDraw.Geometry.gPoint(0, 0), Diameter / 2)
                     c1.PenColor.SystemColor = Color.Gray
                     l.Add(c1)
-                Case ViewTypes3D.E3DModelControl
+                Case ViewTypes3D.Solid
                     ' Filled 20-sided polygon here; the other two modes give an outline circle,
                     ' and any other mode returns an empty list.
                     Dim pl1 As Polyline = Polyline.GetNGon(New Point(0, 0, 0), 20, Diameter / 2)
                     l.AddRange(pl1.To3DFaces(Document, Color.FromArgb(186, 180, 154)))
-                Case ViewTypes3D.E3DWireFrame
+                Case ViewTypes3D.Wireframe
                     Dim c1 As New vdCircle(Document, New VectorDraw.Geometry.gPoint(0, 0), Diameter / 2)
                     c1.PenColor.SystemColor = Color.Gray
                     l.Add(c1)

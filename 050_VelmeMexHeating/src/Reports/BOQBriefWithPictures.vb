@@ -14,7 +14,7 @@ Public Class BOQBriefWithPictures
     Implements IDeferredProduction
 
     Public Sub New(ByVal document As Document, ByVal project As HeatingProject)
-        MyBase.New("", Section.PageOrientations.Default, Section.PaperSizes.Default, -1.0F)
+        MyBase.New("", Section.PageOrientations.Portrait, Section.PaperSizes.A4, -1.0F)
         ' _strings is usable here because VB runs field initializers right after MyBase.New and
         ' before the rest of the constructor body.
         Title = _strings("%%Title%%") & " " & _strings("WithPictures")

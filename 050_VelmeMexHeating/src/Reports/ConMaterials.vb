@@ -14,7 +14,7 @@ Public Class ConMaterials
     Implements IDeferredProduction
 
     Public Sub New(ByVal document As Document, ByVal project As HeatingProject)
-        MyBase.New("", Section.PageOrientations.Default, Section.PaperSizes.Default, -1.0F)
+        MyBase.New("", Section.PageOrientations.Portrait, Section.PaperSizes.A4, -1.0F)
         Title = _strings("%%Title%%")
         ForceEvenPageCount = True
         _doc = document

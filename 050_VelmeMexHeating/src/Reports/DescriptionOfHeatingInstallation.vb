@@ -195,7 +195,7 @@ Namespace Reports
                 Dim Paratext2 As String
                 ' Any fuel other than Gas is printed as oil ("πετρελαίου"). There is no separate
                 ' wording for other fuel values.
-                Paratext2 = $"• Τύπος: <b>Επιδαπέδιος λεβητας {If(BoilerPosition.Model.HeatBoilerTable.Fuel = Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
+                Paratext2 = $"• Τύπος: <b>Επιδαπέδιος λεβητας {If(BoilerPosition.Model.HeatBoilerTable.Fuel = VelmeMex.Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
                        $"• Μέγιστη θερμαντική ικανότητα: <b>{BoilerPosition.Model.Qmax.ToString("N2")} KW</b>" & vbNewLine &
                        $"• Περιεκτικότητα σε νερό: <b>{BoilerPosition.Model.WATER_LT} lt</b>" & vbNewLine &
                        $"• Διαστάσεις   Μ X Π X Υ σε mm: <b>{BoilerPosition.Model.Length} X {BoilerPosition.Model.Depth} X {BoilerPosition.Model.Height}</b>" & vbNewLine &
@@ -218,7 +218,7 @@ Namespace Reports
                 Dim Paratext2 As String
                 ' A gas boiler's capacity comes from its 80/60 rating, not Qmax, and it has no
                 ' water content line, unlike the floor-standing boiler.
-                Paratext2 = $"• Τύπος: <b>Επιτοίχιος λεβητας {If(BoilerPosition.Model.GasBoilerTable.Fuel = Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
+                Paratext2 = $"• Τύπος: <b>Επιτοίχιος λεβητας {If(BoilerPosition.Model.GasBoilerTable.Fuel = VelmeMex.Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
                        $"• Μέγιστη θερμαντική ικανότητα: <b>{BoilerPosition.Model.Q_80_60_max.ToString("N2")} KW</b>" & vbNewLine &
                        $"• Διαστάσεις   Μ X Π X Υ σε mm: <b>{BoilerPosition.Model.Length} X {BoilerPosition.Model.Depth} X {BoilerPosition.Model.Height}</b>" & vbNewLine &
                        $"• Βάρος Λέβητα: <b>{BoilerPosition.Model.KG} kg</b>" & vbNewLine & vbNewLine
@@ -258,13 +258,13 @@ Namespace Reports
 
                 Dim BoilerPosition = CurrentProject.Building.Elements.OfType(Of Elements.HeatingBoiler).First
                 Dim Paratext As String
-                Paratext = $"Ο λέβητας θα θερμαίνεται με επιδαπέδιο καυστήρα {If(BoilerPosition.Model.HeatBoilerTable.Fuel = Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}." & vbNewLine & vbNewLine &
+                Paratext = $"Ο λέβητας θα θερμαίνεται με επιδαπέδιο καυστήρα {If(BoilerPosition.Model.HeatBoilerTable.Fuel = VelmeMex.Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}." & vbNewLine & vbNewLine &
                            $"Ενδεικτικός τύπος καυστήρα που επιλέγεται και τα τεχνικά του στοιχεία είναι :" & vbNewLine & vbNewLine
 
                 Dim Paratext2 As String
                 ' The burner capacity printed is the boiler's own Qmax, not a figure read from a
                 ' burner model.
-                Paratext2 = $"• Τύπος: <b>Καυστήρας {If(BoilerPosition.Model.HeatBoilerTable.Fuel = Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
+                Paratext2 = $"• Τύπος: <b>Καυστήρας {If(BoilerPosition.Model.HeatBoilerTable.Fuel = VelmeMex.Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
                        $"• Μέγιστη θερμαντική ικανότητα: <b>{BoilerPosition.Model.Qmax.ToString("N2")} KW</b>" & vbNewLine &
                        $"• Παροχή καυσίμου: <b>{"..."} </b>" & vbNewLine &
                        $"• Κινητήρας: <b>{"..."} </b>" & vbNewLine
@@ -275,12 +275,12 @@ Namespace Reports
 
                 Dim BoilerPosition = CurrentProject.Building.Elements.OfType(Of Elements.GasBoiler).First
                 Dim Paratext As String
-                Paratext = $"Ο λέβητας θα θερμαίνεται με επιδαπέδιο καυστήρα {If(BoilerPosition.Model.GasBoilerTable.Fuel = Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}." & vbNewLine & vbNewLine &
+                Paratext = $"Ο λέβητας θα θερμαίνεται με επιδαπέδιο καυστήρα {If(BoilerPosition.Model.GasBoilerTable.Fuel = VelmeMex.Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}." & vbNewLine & vbNewLine &
                            $"Ενδεικτικός τύπος καυστήρα που επιλέγεται και τα τεχνικά του στοιχεία είναι :" & vbNewLine & vbNewLine
 
                 Dim Paratext2 As String
                 ' The gas boiler's burner capacity likewise comes from the boiler's 80/60 rating.
-                Paratext2 = $"• Τύπος: <b>Καυστήρας {If(BoilerPosition.Model.GasBoilerTable.Fuel = Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
+                Paratext2 = $"• Τύπος: <b>Καυστήρας {If(BoilerPosition.Model.GasBoilerTable.Fuel = VelmeMex.Products.BoilerFuels.Gas, "αερίου", "πετρελαίου")}</b>" & vbNewLine &
                        $"• Μέγιστη θερμαντική ικανότητα: <b>{BoilerPosition.Model.Q_80_60_max.ToString("N2")} KW</b>" & vbNewLine &
                        $"• Παροχή καυσίμου: <b>{"..."} </b>" & vbNewLine &
                        $"• Κινητήρας: <b>{"..."} </b>" & vbNewLine

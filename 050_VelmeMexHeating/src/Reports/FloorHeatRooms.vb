@@ -33,8 +33,8 @@ Public Class FloorHeatRooms
     'summary Constructor. Needed to initialize style & orientation </summary>
     Public Sub New(ByVal document As VelmeMex.Documents.Document,
                    ByVal project As HeatingProject)
-        MyBase.New(orientation:=VelmeMex.Documents.Section.PageOrientations.Portrait,
-                   size:=VelmeMex.Documents.Section.PaperSizes.A4)
+        MyBase.New(PageOrientation:=VelmeMex.Documents.Section.PageOrientations.Portrait,
+                   PaperSize:=VelmeMex.Documents.Section.PaperSizes.A4)
 
         ' The string file name comes from the class name and the current language, so renaming the
         ' class changes which file is loaded.

@@ -34,7 +34,7 @@ Namespace Reports
         ''' <param name="Project">Έργο θέρμανσης</param>
         ''' <param name="HRooms">Θερμαινόμενοι χώροι προς καταχώριση</param>
         Public Sub New(ByVal document As Document, ByVal project As HeatingProject, Optional ByVal HRooms As IList(Of Room) = Nothing)
-            MyBase.New("", Section.PageOrientations.Auto, Section.PaperSizes.Auto, -1.0F)
+            MyBase.New("", Section.PageOrientations.Portrait, Section.PaperSizes.A4, -1.0F)
             Title = _Strings.LocalizedString("%%Title%%")
             ' Each room starts on a new page, so this keeps the section's page count even.
             ForceEvenPageCount = True

@@ -28,7 +28,7 @@ Public Class BufferTankSketcher
         ' ErrorCheck sketches, so those two never draw the legend even when it is visible.
         If Not (bTank.IsLegendVisible AndAlso sketchType <> Sketcher2D.SketchType.Pale) OrElse sketchType = Sketcher2D.SketchType.Preview Then
             instanceSketch.Figures.AddRange(GetSketch2DWithoutLegend(document, bTank, selected, sketchType).Figures)
-            Sketcher2D.SetDrawOrder(instanceSketch.Figures, "012", Sketcher2D.SetDrawOrderMethod.Default)
+            Sketcher2D.SetDrawOrder(instanceSketch.Figures, "012", Sketcher2D.SetDrawOrderMethod.ToAllFigures)
             ' The name text stands in for the legend. With the legend visible in a Component or
             ' ErrorCheck sketch, neither the legend nor the name is drawn.
             If bTank.IsLegendVisible = False Then

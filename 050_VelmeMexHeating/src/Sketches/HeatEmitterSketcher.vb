@@ -45,7 +45,7 @@ Public Class HeatEmitterSketcher
             ' With a visible legend (Shadow or Fancy sketches) no name text is added.
             If Not hEmit.IsLegendVisible Then VelmeMex.Drawings.CommonSketches.AddVDTextWithObjectName(document, hEmit.Name, p, hEmit.Angle, mySketch.Figures)
         ElseIf hEmit.IsLegendVisible AndAlso
-            sketchType = sketchType.Regular Then
+            sketchType = Sketcher2D.SketchType.Normal Then
             'Element with Legend
             mySketch.Figures.AddRange(Me.GetSketch2DWithLegend(document, hEmit, selected, sketchType).Figures)
         End If
@@ -240,10 +240,10 @@ Public Class HeatEmitterSketcher
         ' unlike the 2D path. The thermostatic head model goes only to the inlet accessories and
         ' stays Nothing for non-radiators or radiators without a head.
         mySketch.Figures.AddRange(hEmit.InletAccessories.Get3DFigures(document, 0, True, myBuilding.ViewSettings.CylinderResolution,
-                                                                    ViewTypes3D.Axonometric0degrees, False, hdlt))
+                                                                    ViewTypes3D.Axonometric3D, False, hdlt))
 
         mySketch.Figures.AddRange(hEmit.OutletAccessories.Get3DFigures(document, 0, True, myBuilding.ViewSettings.CylinderResolution,
-                                                                       ViewTypes3D.Axonometric0degrees, False))
+                                                                       ViewTypes3D.Axonometric3D, False))
         'add arrows to connections points
         If hEmit.PipeRoute Is Nothing Then
             mySketch.Figures.AddRange(hEmit.ConnectionPortInlet.GetArrow3DFigures(document, myBuilding.LengthUnit, myBuilding.ViewSettings.CylinderResolution, Nothing))

@@ -38,7 +38,7 @@ Namespace Sketches
                 sketch2D.Figures.AddRange(GetSketch2DWithoutLegend(document, hGen, selected, sketchType).Figures)
                 ' The draw order is set before the name texts are added, so it covers only the
                 ' element figures.
-                SetDrawOrder(sketch2D.Figures, "012", SetDrawOrderMethod.Default)
+                SetDrawOrder(sketch2D.Figures, "012", SetDrawOrderMethod.ToAllFigures)
                 ' Names are drawn as plain text only when the legend is hidden. A NoLegend sketch
                 ' of an element with a visible legend therefore shows neither legend nor name.
                 If Not hGen.IsLegendVisible Then
@@ -212,9 +212,9 @@ Namespace Sketches
             ' GetSketch3DWithoutPipeAccessories pass.
             figs3D.AddRange(GetSketch3DWithoutPipeAccessories(document, hGen, selected, True).Figures)
             sketch3d.Figures.AddRange(figs3D)
-            ' Accessories are always drawn for the Right view and ignore the selection colour.
-            sketch3d.Figures.AddRange(hGen.InletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Right, False, Nothing, Nothing, Nothing))
-            sketch3d.Figures.AddRange(hGen.OutletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Right, False, Nothing, Nothing, Nothing))
+            ' Accessories are always drawn rendered and ignore the selection colour.
+            sketch3d.Figures.AddRange(hGen.InletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Render, False, Nothing, Nothing, Nothing))
+            sketch3d.Figures.AddRange(hGen.OutletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Render, False, Nothing, Nothing, Nothing))
             '
             ' Connection arrows when no pipe is attached.
             '

@@ -149,7 +149,7 @@ Namespace Sketches
                                 Dim pm As New Geometry.Point(p2.X + (p1.X - p2.X) * 0.75, p1.Y)
                                 Dim line = New VelmeMex.Geometry.Polyline(New Geometry.Point() {p1, pm, p2})
                                 line.FilletByAddingVertexes(20, 6)
-                                chart.AddPolyline(line, "", Color.Red, LineTypes.Curved, , , , )
+                                chart.AddPolyline(line, "", Color.Red, LineTypes.SOLID, , , , )
                             End If
                             ' Marks are placed only at segment start points. A point that is only
                             ' ever a target gets no mark of its own.

@@ -62,7 +62,7 @@ Namespace Sketches
 			End If
 		End Function
 
-		Private Function GetLegend2dFigures(ByVal legend As Architectural.Elements.Legend, ByVal selected As Boolean) _
+		Private Function GetLegend2dFigures(ByVal legend As SymbolsLegend, ByVal selected As Boolean) _
 			As List(Of vdFigure)
 			' This CType throws if the legend is not a SymbolsLegend.
 			Dim group As List(Of vdFigure) = GetSymbolsLegend2dFigures(CType(legend, SymbolsLegend))
@@ -77,14 +77,14 @@ Namespace Sketches
 			Dim bb As Geometry.Box = vdUtil.Figures.GetBoundingBox(group)
 
 			' The order matters. The top-left corner is moved to the origin, then the table is
-			' rotated and uniformly scaled about that corner, then moved to legend.Point.
-			' legend.Point is therefore where the table's top-left corner lands, and the corner
+			' rotated and uniformly scaled about that corner, then moved to legend.TopLeft.
+			' legend.TopLeft is therefore where the table's top-left corner lands, and the corner
 			' stays fixed under rotation and scale. legend.Angle is in degrees.
 			Dim ctm As New VectorDraw.Geometry.Matrix()
 			ctm.TranslateMatrix(-1 * bb.TopLeft.TogPoint)
 			ctm.RotateZMatrix(Angle.DToR(legend.Angle, False))
 			ctm.ScaleMatrix(legend.Scale, legend.Scale, 1)
-			ctm.TranslateMatrix(legend.Point.TogPoint)
+			ctm.TranslateMatrix(legend.TopLeft.TogPoint)
 			group.ForEach(Sub(f)
 							  f.Transformby(ctm)
 							  If (Not selected) Then
@@ -99,7 +99,7 @@ Namespace Sketches
 							  If vdUtil.Colors.IsBlack(f.PenColor.SystemColor) Then f.PenColor.IsForGround = True
 						  End Sub)
 			' The stored geometry is the bounding box after the transform, in drawing coordinates.
-			legend.UpdateGeometry(vdUtil.Figures.GetBoundingBox(group))
+			legend.SetBoundingBox(vdUtil.Figures.GetBoundingBox(group))
 			Return group
 		End Function
 

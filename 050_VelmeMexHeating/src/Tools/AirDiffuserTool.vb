@@ -130,7 +130,7 @@ Public Class AirDiffuserTool
 #Region "Public Methods"
 
     Public Sub Activate(Optional ToolActivationArgs As Object = Nothing) Implements ITool.Activate
-        SetCursor(CursorType.vdCrossCursor)
+        SetCursor(CursorType.Crosshair)
 
         ' Rooms are cached once per activation. Rooms added later, or a change of active floor,
         ' are only seen after the tool is activated again. ActionDraw and MouseUp need this list,
@@ -155,7 +155,7 @@ Public Class AirDiffuserTool
     End Sub
 
     Public Sub Reset() Implements ITool.Reset
-        SetCursor(CursorType.vdStdCursor)
+        SetCursor(CursorType.Arrow)
     End Sub
 
     Public Sub DeactivateTool() Implements ITool.DeactivateTool
@@ -206,7 +206,7 @@ Public Class AirDiffuserTool
         Dim bact As BaseAction = DirectCast(action, ActionManager)
         Dim figs As List(Of vdFigure) = New List(Of vdFigure)
         Dim point As aPoint = GetCurrentPoint(bact)
-        SetCursor(CursorType.vdCrossCursor)
+        SetCursor(CursorType.Crosshair)
 
         ' If rooms overlap, the first one in the cached list that contains the point is used.
         Dim currentRoom As Room = _rooms.FirstOrDefault(Function(r) r.ArchRoom.Polyline.Includes(point))
@@ -769,11 +769,11 @@ Public Class AirDiffuserTool
                 ' Add snap to point
                 result.AddRange(VelmeMex.Architectural.Sketches.ActionDrawFigures.GetSnapToPointFigures(vd.BaseControl.ActiveDocument, displacedPoint.TogPoint, Nothing))
                 ' Set correct cursor
-                DocumentExtensions.SetCursor(vd, CursorType.crossSnapCursor)
+                DocumentExtensions.SetCursor(vd, CursorType.Magnet)
 
             Else
                 ' Set correct cursor
-                DocumentExtensions.SetCursor(vd, CursorType.crossAdd)
+                DocumentExtensions.SetCursor(vd, CursorType.Add)
 
             End If
             Dim AirDiffuserFigures = airDiffuser.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Preview, Nothing).Figures

@@ -114,7 +114,7 @@ Namespace Tools
         ''' the project's default model.
         ''' </summary>
         Public Sub Activate(Optional ByVal ToolActivationArgs As Object = Nothing) Implements ITool.Activate
-            SetCursor(CursorType.CustomPen)
+            SetCursor(CursorType.Pencil)
 
             flatManager.UpdateFlatsCombo()
             '   Initialize dummy element used for previews etc
@@ -732,7 +732,7 @@ Namespace Tools
 
             ' Only a press on the legend box tagged "indoor" moves the legend preview. Any other
             ' press previews the whole tank.
-            If DownPoint.Type = aPoint.PointType.LegendBox Then
+            If DownPoint.Type = aPoint.PointType.Legend Then
                 If DownPoint.Tag.ToLowerInvariant = "indoor" Then
                     Dim NewLegendPoint = Element.LegendPoint.GetDisplaced(DownPoint, CurrentPoint)
 
@@ -740,7 +740,7 @@ Namespace Tools
                 End If
             Else
                 Dim pt As New Geometry.Point(Element.Point)
-                ret.AddRange(Element.GetSketch(Document.vdDoc, False).Figures)
+                ret.AddRange(Element.GetSketch(Document.vdDoc, False, Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures)
 
                 Dim displacedPoint = pt.GetDisplaced(DownPoint, CurrentPoint)
 
@@ -764,7 +764,7 @@ Namespace Tools
             ' A press that hits the legend, by point type or by legend bounding box, changes only
             ' LegendPoint. Any other press changes Point. Each change keeps the current value as
             ' the undo value.
-            If (fromPoint.Type = aPoint.PointType.LegendBox OrElse element.LegendBoundingBox.IsPointInside(fromPoint, 0)) OrElse (BufferTankElement IsNot Nothing AndAlso BufferTankElement.LegendBoundingBox.IsPointInside(fromPoint, 0)) Then
+            If (fromPoint.Type = aPoint.PointType.Legend OrElse element.LegendBoundingBox.IsPointInside(fromPoint, 0)) OrElse (BufferTankElement IsNot Nothing AndAlso BufferTankElement.LegendBoundingBox.IsPointInside(fromPoint, 0)) Then
                 'ΜΕΤΑΚΙΝΗΣΗ ΛΕΖΑΝΤΑΣ
                 If fromPoint.Tag IsNot Nothing AndAlso fromPoint.Tag.ToLowerInvariant = "indoor" OrElse (BufferTankElement IsNot Nothing AndAlso BufferTankElement.LegendBoundingBox.IsPointInside(fromPoint, 0)) Then
 
@@ -831,7 +831,7 @@ Namespace Tools
             DummyElement.Angle = Geometry.Angle.RToD(angleInRads)
             DummyElement.UpdateGeometry()
 
-            ret.AddRange(DummyElement.GetSketch(document, False).Figures)
+            ret.AddRange(DummyElement.GetSketch(document, False, Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures)
             Return ret
         End Function
 #End Region

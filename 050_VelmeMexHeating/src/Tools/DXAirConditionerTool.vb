@@ -139,7 +139,7 @@ Namespace Tools
 
 #Region "ITool Methods"
 		Public Sub Activate(Optional ToolActivationArgs As Object = Nothing) Implements ITool.Activate
-			SetCursor(CursorType.AddObject)
+			SetCursor(CursorType.Add)
 			_Rooms = ActiveProject.Rooms(Nothing, ActiveProject.Building.ActiveFloor)
 			_Walls = ActiveProject.Building.GetWalls(ActiveProject.Building.ActiveFloor)
 			' Rooms, walls and slabs are read once for the active floor when the tool is

@@ -361,19 +361,19 @@ Public Class FloorHeatingTool
 
             ' Free From ends are typed LeftOffset and free To ends RightOffset.
             If DisplaceLeftPlineFromPoint Then
-                Output.Add(New aPoint(Wall.LeftLine.FromPoint, Wall, aPoint.PointType.LeftOffset))
+                Output.Add(New aPoint(Wall.LeftLine.FromPoint, Wall, aPoint.PointType.WallLeftFromPoint))
             End If
 
             If DisplaceLeftPlineToPoint Then
-                Output.Add(New aPoint(Wall.LeftLine.ToPoint, Wall, aPoint.PointType.RightOffset))
+                Output.Add(New aPoint(Wall.LeftLine.ToPoint, Wall, aPoint.PointType.WallLeftToPoint))
             End If
 
             If DisplaceRightPlineFromPoint Then
-                Output.Add(New aPoint(Wall.RightLine.FromPoint, Wall, aPoint.PointType.LeftOffset))
+                Output.Add(New aPoint(Wall.RightLine.FromPoint, Wall, aPoint.PointType.WallRightFromPoint))
             End If
 
             If DisplaceRightPlineToPoint Then
-                Output.Add(New aPoint(Wall.RightLine.ToPoint, Wall, aPoint.PointType.RightOffset))
+                Output.Add(New aPoint(Wall.RightLine.ToPoint, Wall, aPoint.PointType.WallRightToPoint))
             End If
         Next
 
@@ -904,7 +904,7 @@ Public Class FloorHeatingTool
 
 
         ' Here an entry point is tested before the legend; GetMoveChanges tests the legend first.
-        If downPoint.Type = aPoint.PointType.UFHEntryPoint Then
+        If downPoint.Type = aPoint.PointType.UnderfloorCircuitPipeEntryPoint Then
             Return GetMoveEntryPointPreview(vd, downPoint, currentPoint, circuit)
         ElseIf downPoint.Type = aPoint.PointType.Legend OrElse
                 circuit.LegendBoundingBox.IsPointInside(downPoint) Then
@@ -975,7 +975,7 @@ Public Class FloorHeatingTool
         End If
 
         Select Case downPoint.Type
-            Case aPoint.PointType.RoomSegment
+            Case aPoint.PointType.PolylineEdgePoint
                 'Displace polyline vertex
                 For Each v In circuit.CircuitPolyline.Vertexes
                     If v = downPoint Then
@@ -1022,7 +1022,7 @@ Public Class FloorHeatingTool
         'determine if the movement is for legend or for circuit or for entry point
         If fromPoint.Type = aPoint.PointType.Legend OrElse circuit.LegendBoundingBox.IsPointInside(fromPoint) Then
             Return GetMoveLegendChanges(fromPoint, toPoint, circuit)
-        ElseIf fromPoint.Type = aPoint.PointType.UFHEntryPoint Then
+        ElseIf fromPoint.Type = aPoint.PointType.UnderfloorCircuitPipeEntryPoint Then
             Return GetMoveEntryPointChanges(fromPoint, toPoint, circuit)
         End If
 
@@ -1058,7 +1058,7 @@ Public Class FloorHeatingTool
     Private Shared Function GetMoveConnectedPipesChanges(fromPoint As aPoint, toPoint As aPoint, circuit As Elements.UnderfloorCircuit) As List(Of Undo.UndoableChange)
         Dim Output As New List(Of Undo.UndoableChange)
         ' Only drags that start on a circuit vertex carry connected pipes along.
-        If fromPoint.Type <> aPoint.PointType.CircuitVertex Then
+        If fromPoint.Type <> aPoint.PointType.PolylinePoint Then
             Return New List(Of Undo.UndoableChange)
         End If
 
@@ -1142,7 +1142,7 @@ Public Class FloorHeatingTool
         End If
 
         Select Case FromPoint.Type
-            Case aPoint.PointType.RoomSegment
+            Case aPoint.PointType.PolylineEdgePoint
                 'Displace polyline vertex
                 For Each v In Circuit.CircuitPolyline.Vertexes
                     If v = FromPoint Then
@@ -1222,7 +1222,7 @@ Public Class FloorHeatingTool
         ' The tag decides the cursor; "invalid" shows No, and MouseUp ignores such clicks.
         Select Case pt.Tag?.ToLowerInvariant
             Case "invalid" : SetCursor(Drawings.CursorType.No)
-            Case "select" : SetCursor(Drawings.CursorType.Selection)
+            Case "select" : SetCursor(Drawings.CursorType.SelectObject)
             Case Else : SetCursor(Drawings.CursorType.Normal)
         End Select
 
@@ -1270,7 +1270,7 @@ Public Class FloorHeatingTool
                     Output.AddRange(GetSnapToPointFigures(document, pt.TogPoint))
                 End If
 
-                If pt.Type = aPoint.PointType.RoomSegment Then
+                If pt.Type = aPoint.PointType.PolylineEdgePoint Then
                     Output.AddRange(GetSnapToWallLineFigures(document, pt.TogPoint))
                 End If
                 Output.AddRange(GetPolylineFigures(pt, 0, Color.Blue, True, True))
@@ -1452,7 +1452,7 @@ Public Class FloorHeatingTool
                             ' The cursor is pulled onto the stepped line, and p2 becomes the turn
                             ' vertex placed before it.
                             pt.SetPoint(p)
-                            output.Add(New aPoint(p2, Nothing, aPoint.PointType.CreatedVertex))
+                            output.Add(New aPoint(p2, Nothing, aPoint.PointType.PolylinePoint))
                             If mouseDownPt IsNot Nothing Then
                                 mouseDownPt.SetPoint(p)
                                 ' Keeping p2 in ExtraProperties lets a drag that starts from this
@@ -1471,7 +1471,7 @@ Public Class FloorHeatingTool
             ' start after it.
             If TypeOf mouseDownPt.ExtraProperties Is Geometry.Point Then
                 Polyline.Vertexes.Add(New Geometry.Vertex(CType(mouseDownPt.ExtraProperties, Geometry.Point)))
-                output.Add(New aPoint(CType(mouseDownPt.ExtraProperties, Geometry.Point), Nothing, aPoint.PointType.CreatedVertex))
+                output.Add(New aPoint(CType(mouseDownPt.ExtraProperties, Geometry.Point), Nothing, aPoint.PointType.PolylinePoint))
             End If
 
             ' The list is copied before any runs are made. Trimming below therefore tests only
@@ -1514,8 +1514,8 @@ Public Class FloorHeatingTool
                         End If
                     Next
 
-                    output.Add(New aPoint(from, Nothing, aPoint.PointType.CreatedVertex))
-                    output.Add(New aPoint([to], Nothing, aPoint.PointType.CreatedVertex))
+                    output.Add(New aPoint(from, Nothing, aPoint.PointType.PolylinePoint))
+                    output.Add(New aPoint([to], Nothing, aPoint.PointType.PolylinePoint))
                 Next
                 'the cursor location
                 pt.SetPoint(output(output.Count - 1))
@@ -1816,7 +1816,7 @@ Public Class FloorHeatingTool
                 End If
                 If proj.Distance2D(p) < off Then
                     ' The RoomSegment type makes the preview draw the wall-line snap figure.
-                    Vtxs.Add(New aPoint(proj, Room.ArchRoom, aPoint.PointType.RoomSegment, -1, ""))
+                    Vtxs.Add(New aPoint(proj, Room.ArchRoom, aPoint.PointType.PolylineEdgePoint, -1, ""))
                     Vtxs(Vtxs.Count - 1).OffsetPolyline = Room.ArchRoom.Polyline
                 End If
             Next

@@ -71,7 +71,7 @@ Namespace Tools
 		Private ReadOnly _StatusLabel As System.Windows.Forms.Label
 		Private ReadOnly _Tooltip As Architectural.UI.Tooltip
 		
-		Private ReadOnly _MouseCursor As CursorType = CursorType.InsertHeatEmitter
+		Private ReadOnly _MouseCursor As CursorType = CursorType.Add
 		
 		Private _ContextMenu As ContextMenuStrip
 		Private _CMArrow As ToolStripMenuItem
@@ -345,7 +345,7 @@ Namespace Tools
 		End Sub
 		
 		Public Sub Reset() Implements ITool.Reset
-			SetCursor(CursorType.InsertHeatEmitter)
+			SetCursor(CursorType.Add)
 		End Sub
 		
 		''' <summary>
@@ -504,7 +504,7 @@ Namespace Tools
 			Dim offset As Double = Element.Floor.Building.DefaultValues.PointProximityThresholdPixels * vd.BaseControl.ActiveDocument.ActiveLayOut.PixelSize
 			Dim result As New List(Of vdFigure)
 			
-			If DownPoint.Type = VelmeMex.Architectural.Elements.aPoint.PointType.LegendAnchor OrElse Element.LegendBoundingBox.IsPointInside(DownPoint, 0.0) Then
+			If DownPoint.Type = VelmeMex.Architectural.Elements.aPoint.PointType.Legend OrElse Element.LegendBoundingBox.IsPointInside(DownPoint, 0.0) Then
 				    
 				'check displacement df move legendpoint
 				Dim legendDisplacedPoint As Point = Element.LegendPoint.GetDisplaced(DownPoint, CurrentPoint)
@@ -540,13 +540,13 @@ Namespace Tools
 				'if snap then draw grip
 				If SnapPointFound Then
 					result.AddRange(VelmeMex.Architectural.Sketches.ActionDrawFigures.GetSnapToPointFigures((vd.BaseControl.ActiveDocument), ElementDisplacedPoint.TogPoint))
-					vd.SetCursor(CursorType.SnapToGeneralPoint)
+					vd.SetCursor(CursorType.Magnet)
 				Else
 					vd.SetCursor(CursorType.Move)
 				End If
 				
 				
-				Dim figures As List(Of vdFigure) = Element.GetSketch(Document.vdDoc).Figures
+				Dim figures As List(Of vdFigure) = Element.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Preview).Figures
 				' The two translations net to ElementDisplacedPoint − Point. The sketch figures
 				' are transformed in place and returned.
 				Dim xfmMove As Matrix = New Matrix
@@ -577,7 +577,7 @@ Namespace Tools
 			Dim changes As New List(Of UndoableChange)
 			Dim Msg As String = ""
 			
-			If FromPoint.Type = VelmeMex.Architectural.Elements.aPoint.PointType.LegendAnchor OrElse Element.LegendBoundingBox.IsPointInside(FromPoint, 0.0) Then
+			If FromPoint.Type = VelmeMex.Architectural.Elements.aPoint.PointType.Legend OrElse Element.LegendBoundingBox.IsPointInside(FromPoint, 0.0) Then
 				'check displacement df move legendpoint
 				Dim legendDisplacedPoint As Point = Element.LegendPoint.GetDisplaced(FromPoint, ToPoint)
 				changes.Add(New UndoableChange(Element, "LegendPoint", New Point(legendDisplacedPoint), Element.LegendPoint, Nothing))
@@ -642,7 +642,7 @@ Namespace Tools
 				Next
 				Dim currentline As New VelmeMex.Geometry.Line(FromPoint, ToPoint, "")
 				
-				If TypeOf Element Is DHWBoiler AndAlso FromPoint.Type = VelmeMex.Architectural.Elements.aPoint.PointType.DHWBoilerConnection Then
+				If TypeOf Element Is DHWBoiler AndAlso FromPoint.Type = VelmeMex.Architectural.Elements.aPoint.PointType.ConnectionPoint Then
 					Dim dHWB As DHWBoiler = DirectCast(Element, DHWBoiler)
 					Dim Angle As Double = ToPoint.GetAngle(dHWB.CenterPoint)
 					ElementDisplacedPoint = dHWB.CenterPoint.Polar(Angle + Math.PI, dHWB.ConnectionPointOffsetΧ + dHWB.DiameterU / 2)
@@ -1391,13 +1391,13 @@ Namespace Tools
 					Me.DummyRadiator.Model = CType(Me.DefaultModel, RadiatorModel)
 					DummyRadiator.Point = pt
 					DummyRadiator.Angle = Geometry.Angle.RToD(RotationalAngle)
-					figures.AddRange(DummyRadiator.GetSketch(document).Figures)
+					figures.AddRange(DummyRadiator.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 					
 				Case HeatEmitterTool.ElementType.FCU_Normal
 					Me.DummyFCUNormal.Model = CType(Me.DefaultModel, FCUModel)
 					DummyFCUNormal.Point = pt
 					DummyFCUNormal.Angle = Geometry.Angle.RToD(RotationalAngle)
-					figures.AddRange(DummyFCUNormal.GetSketch(document).Figures)
+					figures.AddRange(DummyFCUNormal.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 					
 				Case HeatEmitterTool.ElementType.FCU_Ducted
 					Me.DuumyFCUDuctedPreview.Model = CType(Me.DefaultModel, FCUModel)
@@ -1406,14 +1406,14 @@ Namespace Tools
 					' Matches the XAxisAngle set on placed ducted units in AddHeatingElement.
 					DuumyFCUDuctedPreview.XAxisAngle = 90.0
 					
-					figures.AddRange(DuumyFCUDuctedPreview.GetSketch(document).Figures)
+					figures.AddRange(DuumyFCUDuctedPreview.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 				
 					
 				Case HeatEmitterTool.ElementType.DHWBoiler
 					Me.DummyDHWBoiler.Model = CType(Me.DefaultModel, DHWBoilerModel)
 					DummyDHWBoiler.Point = pt
 					DummyDHWBoiler.Angle = Geometry.Angle.RToD(RotationalAngle)
-					figures.AddRange(DummyDHWBoiler.GetSketch(document).Figures)
+					figures.AddRange(DummyDHWBoiler.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures)
 			End Select
 			
 			Return figures

@@ -27,7 +27,7 @@ Namespace Tools
 
         Private _StatusLabel As Label
         Private _Tooltip As Architectural.UI.Tooltip
-        Private _MouseCursor As Drawings.CursorType = CursorType.EmptyBox
+        Private _MouseCursor As Drawings.CursorType = CursorType.SquareOutline
 
         Private _ExtraTools As HeatingExtraTools
 
@@ -165,7 +165,7 @@ Namespace Tools
 #Region "State"
 
         Public Sub Activate(Optional ToolActivationArgs As Object = Nothing) Implements Architectural.Tools.ITool.Activate
-            SetCursor(CursorType.Element)
+            SetCursor(CursorType.Add)
 
             flatManager.UpdateFlatsCombo()
 
@@ -196,7 +196,7 @@ Namespace Tools
         End Sub
 
         Public Sub Reset() Implements Architectural.Tools.ITool.Reset
-            SetCursor(CursorType.EmptyBox)
+            SetCursor(CursorType.SquareOutline)
             _Point1 = Nothing
             _angleInDegrees = 0.0
         End Sub
@@ -729,12 +729,12 @@ Namespace Tools
                     Dim Hp As Elements.HeatPump = CType(Element, Elements.HeatPump)
                     If Not (DownPoint.Tag Is Nothing) AndAlso DownPoint.Tag.ToLowerInvariant = "indoor" Then
                         ElePoint = New Geometry.Point(Hp.IndoorPoint)
-                        figures.AddRange(CType(Hp.GetSketchIndoorUnit(Document.vdDoc, selection:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
+                        figures.AddRange(CType(Hp.GetSketchIndoorUnit(Document.vdDoc, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
                     Else
-                        figures.AddRange(CType(Hp.GetSketch(Document.vdDoc, selection:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
+                        figures.AddRange(CType(Hp.GetSketch(Document.vdDoc, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
                     End If
                 Else
-                    figures.AddRange(CType(Element.GetSketch(Document.vdDoc, selection:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
+                    figures.AddRange(CType(Element.GetSketch(Document.vdDoc, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
                 End If
 
                 Dim DisplacedPoint As Geometry.Point = ElePoint.GetDisplaced(DownPoint, CurrentPoint)
@@ -918,19 +918,19 @@ Namespace Tools
                         _HeatingBoilerPreview.Point = pt
                         _HeatingBoilerPreview.Angle = Geometry.Angle.RToD(rotAngle)
                         _HeatingBoilerPreview.UpdateGeometry()
-                        figures.AddRange(CType(_HeatingBoilerPreview.GetSketch(document, selection:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
+                        figures.AddRange(CType(_HeatingBoilerPreview.GetSketch(document, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
 
                     Case GeneratorType.WallHungBoiler
                         _GasBoilerPreview.Point = pt
                         _GasBoilerPreview.Angle = Geometry.Angle.RToD(rotAngle)
                         _GasBoilerPreview.UpdateGeometry(True)
-                        figures.AddRange(CType(_GasBoilerPreview.GetSketch(document, selection:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
+                        figures.AddRange(CType(_GasBoilerPreview.GetSketch(document, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
 
                     Case GeneratorType.HeatPump
                         _HeatPumpPreview.Point = pt
                         _HeatPumpPreview.Angle = Geometry.Angle.RToD(rotAngle)
                         _HeatPumpPreview.UpdateGeometry()
-                        figures.AddRange(CType(_HeatPumpPreview.GetSketch(document, selection:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
+                        figures.AddRange(CType(_HeatPumpPreview.GetSketch(document, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
 
                 End Select
             Else
@@ -940,7 +940,7 @@ Namespace Tools
                         _HeatPumpPreview.IndoorPoint = pt
                         _HeatPumpPreview.Angle = Geometry.Angle.RToD(rotAngle)
                         _HeatPumpPreview.UpdateGeometry()
-                        figures.AddRange(CType(_HeatPumpPreview.GetSketchIndoorUnit(document, selection:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
+                        figures.AddRange(CType(_HeatPumpPreview.GetSketchIndoorUnit(document, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
                     Case Else
                 End Select
             End If

@@ -117,7 +117,7 @@ Public Class HeatRecoveryVentilatorTool
 
     Public Sub Activate(Optional ToolActivationArgs As Object = Nothing) Implements ITool.Activate
 
-        SetCursor(CursorType.Create)
+        SetCursor(CursorType.Add)
         ' Rooms are read once per activation, for the floor that is active at that moment.
         _rooms = ActiveProject.Rooms(Nothing, ActiveProject.Building.ActiveFloor)
         ' The preview HRV is created once and reused on later activations. Its legend is switched
@@ -134,7 +134,7 @@ Public Class HeatRecoveryVentilatorTool
     End Sub
 
     Public Sub Reset() Implements ITool.Reset
-        SetCursor(CursorType.DefaultArrow)
+        SetCursor(CursorType.Arrow)
     End Sub
 
     Public Sub DeactivateTool() Implements ITool.DeactivateTool
@@ -187,7 +187,7 @@ Public Class HeatRecoveryVentilatorTool
 
         Dim currentPoint As aPoint = GetCurrentPoint(act)
 
-        SetCursor(CursorType.Create)
+        SetCursor(CursorType.Add)
 
         ' r is Nothing when the cursor is outside every room, and the status bar then shows only
         ' the coordinates.
@@ -610,7 +610,7 @@ Public Class HeatRecoveryVentilatorTool
         ' A drag that starts on the legend box centre or anywhere inside the legend bounding box
         ' moves only the legend. The HRV point, its room and its connected pipes stay where they
         ' are.
-        If fromPoint.Type = aPoint.PointType.LegendBoxCenter OrElse (element.LegendBoundingBox IsNot Nothing AndAlso element.LegendBoundingBox.IsPointInside(fromPoint)) Then
+        If fromPoint.Type = aPoint.PointType.Legend OrElse (element.LegendBoundingBox IsNot Nothing AndAlso element.LegendBoundingBox.IsPointInside(fromPoint)) Then
             changes.Add(New UndoableChange(element, "LegendPoint",
                                            New Geometry.Point(newLegendPoint), element.LegendPoint))
         Else

@@ -123,7 +123,7 @@ Public Class pnlInstallationsGeneral
 
         Call EnableDisableTools()
 
-        SetTreeViewTheme(ProjectTree)
+        VelmeMex.WindowsForms.Treeview.SetTreeViewTheme(ProjectTree)
     End Sub
     Private Sub SetIcons()
         cmnuAddTable.Image = VelmeMex.Imaging.Utils.GetImage("Common\Add.png")
@@ -604,7 +604,7 @@ Public Class pnlInstallationsGeneral
     ''' </summary>
     Private Sub RefreshCategoryNode(cat As Categories)
 
-        Dim lNodes As List(Of TreeNode) = GetTreeNodesN(ProjectTree.Nodes, $"C:{CInt(cat)}")
+        Dim lNodes As List(Of TreeNode) = VelmeMex.WindowsForms.Treeview.GetTreeNodesN(ProjectTree.Nodes, $"C:{CInt(cat)}")
 
         If lNodes.Count > 0 Then
             Dim lNode As TreeNode = lNodes(0)
@@ -657,7 +657,7 @@ Public Class pnlInstallationsGeneral
             If TypeOf (e.Node.Tag) Is ModelTable Then
                 cmnuRemoveTable.Enabled = True
                 cmnuResetTable.Enabled = True
-                lCat = GetNodeID(e.Node.Parent)
+                lCat = VelmeMex.WindowsForms.Treeview.GetNodeID(e.Node.Parent)
             Else
                 cmnuRemoveTable.Enabled = False
                 cmnuResetTable.Enabled = False

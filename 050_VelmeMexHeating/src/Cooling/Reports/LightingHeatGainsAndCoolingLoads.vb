@@ -26,7 +26,7 @@ Namespace Cooling.Reports
 
         Public Sub New(ByVal document As Document, ByVal project As HeatingProject,
                        ByVal Lighting As RoomLighting, ByVal TableRows As TList(Of HeatGainAnalysisTableRow), tmpDoc As vdDocument)
-            MyBase.New("", VelmeMex.Documents.Section.PageOrientations.Portrait, VelmeMex.Documents.Section.PaperSizes.SquareA4)
+            MyBase.New("", VelmeMex.Documents.Section.PageOrientations.Portrait, VelmeMex.Documents.Section.PaperSizes.A4)
 
             _strings = New LocalizedStrings(String.Format("rptAirLoads_{0}", Applications.Application.Current.Language))
             Title = "Αναλυτικός υπολογισμός θερμικών κερδών και ψυκτικών φορτίων 24ώρου από φωτιστικά δια ακτινοβολίας"

@@ -31,7 +31,7 @@ Public Class PeopleHeatGainsAndCoolingLoads
     ''' is called. TableRows supplies the hourly rows in their listed order.
     ''' </summary>
     Public Sub New(document As Document, project As HeatingProject, people As RoomPeople, TableRows As VelmeMex.DataTypes.TList(Of HeatGainAnalysisTableRow), tmpDoc As VectorDraw.Professional.vdObjects.vdDocument)
-        MyBase.New("", PageOrientations.Default, PaperSizes.Default)
+        MyBase.New("", PageOrientations.Portrait, PaperSizes.A4)
         Me._strings = New Localization.LocalizedStrings(String.Format("rptAirLoads_{0}", Applications.Application.Current.Language))
         Me.Title = "Αναλυτικός υπολογισμός θερμικών κερδών και ψυκτικών φορτίων 24ώρου από ανθρώπους διά ακτινοβολίας"
         Me._doc = document

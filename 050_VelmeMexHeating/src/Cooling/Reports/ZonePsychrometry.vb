@@ -28,7 +28,7 @@ Namespace Cooling.Reports
 
         Public Sub New(document As Document, project As HeatingProject, flats As IEnumerable(Of Flat))
             ' The base gets an empty title; Title is set just below from the localized strings.
-            MyBase.New("", Section.PageOrientations.PortraitPrimary)
+            MyBase.New("", Section.PageOrientations.Portrait)
             ' The resource name joins the type name and the current language, e.g.
             ' "rptZonePsychrometry_" followed by the language value.
             _strings = New LocalizedStrings($"rpt{ TypeName(Me) }_{ Applications.Application.Current.Language }")

@@ -157,9 +157,9 @@ Partial Public Class pnlAirDiffuserModelSpecific
     Private WithEvents XGridTechnicalData As XGrid
     Private WithEvents XGridConnections As XGrid
     ''' <summary>
-    ''' Default render mode; it is also reset to Render2 whenever a new 3D document initialises.
+    ''' Default render mode; it is also reset to Render whenever a new 3D document initialises.
     ''' </summary>
-    Private _RenderMode As VelmeMex.Drawings.ViewTypes3D = (VelmeMex.Drawings.ViewTypes3D.Render2)
+    Private _RenderMode As VelmeMex.Drawings.ViewTypes3D = (VelmeMex.Drawings.ViewTypes3D.Render)
     Dim toolVDGraph As ToolStrip
     Dim toolVD3DModel As ToolStrip
 
@@ -223,9 +223,9 @@ Partial Public Class pnlAirDiffuserModelSpecific
         ' duplicate them.
         If VD3DToolStrip2.Items.Count = 0 Then Applications.WindowsForms.ToolsHandler.AddViewButtons(VD3DToolStrip2, document, AddressOf VD3DToolstrip2Click)
 
-        ' The stored mode is reset to Render2 to match the Render mode set on the new document
+        ' The stored mode is reset to Render to match the Render mode set on the new document
         ' above.
-        _RenderMode = VelmeMex.Drawings.ViewTypes3D.Render2
+        _RenderMode = VelmeMex.Drawings.ViewTypes3D.Render
         document.GlobalRenderProperties.CustomRenderTypeName = ""
 
     End Sub
@@ -934,7 +934,7 @@ Partial Public Class pnlAirDiffuserModelSpecific
             Select Case button.Name.ToLowerInvariant
                 Case "wireframe" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Wire2d : _RenderMode = Drawings.ViewTypes3D.Wireframe : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
                 Case "hide" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Hide : _RenderMode = Drawings.ViewTypes3D.Hide : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
-                Case "render" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Render : _RenderMode = Drawings.ViewTypes3D.Render2 : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
+                Case "render" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Render : _RenderMode = Drawings.ViewTypes3D.Render : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
                 Case Else : VelmeMex.Applications.WindowsForms.ToolsHandler.VDrawToolAction(button.Name, doc)
             End Select
         End If

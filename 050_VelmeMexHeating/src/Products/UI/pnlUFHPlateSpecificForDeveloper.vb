@@ -645,13 +645,13 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
         For Each v As VectorDraw.Geometry.Vertex In fig.VertexList
             Dim ap As New aPoint(New Geometry.Point(v, 1))
-            ap.Type = aPoint.PointType.VectorDraw
+            ap.Type = aPoint.PointType.PolylinePoint
             AddGripFigure(ap)
         Next
 
         For Each ps As Polyline.PolySegment In _GeneratingPolyline.PolySegments
             Dim ap As New aPoint(ps.MidPoint)
-            ap.Type = aPoint.PointType.MidPoint
+            ap.Type = aPoint.PointType.PolylineEdgePoint
             ' The segment stored on the grip gives AddGripFigure the angle for orienting its arcs.
             ap.ExtraProperties = New Polyline.PolySegment(New VelmeMex.Geometry.Vertex(ps.StartVertex), New VelmeMex.Geometry.Vertex(ps.EndVertex))
             AddGripFigure(ap)
@@ -977,7 +977,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim shapesAdded As List(Of vdFigure) = New List(Of vdFigure)
 
         Select Case grip.Type
-            Case aPoint.PointType.MidPoint
+            Case aPoint.PointType.PolylineEdgePoint
                 Dim angle As Double = 0
                 If TypeOf grip.ExtraProperties Is Polyline.PolySegment Then
                     angle = DirectCast(grip.ExtraProperties, Polyline.PolySegment).Angle
@@ -1010,7 +1010,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                     .HatchProperties.FillColor.SystemColor = Color.White
                     ' Vertex grips are filled with the background colour; other square grips stay
                     ' white.
-                    If grip.Type = aPoint.PointType.VectorDraw Then .HatchProperties.FillColor.IsBackGround = True
+                    If grip.Type = aPoint.PointType.PolylinePoint Then .HatchProperties.FillColor.IsBackGround = True
 
                 End With
 

@@ -284,7 +284,7 @@ Namespace Tools.FloorHeating
 
             ' The offset is 25 screen pixels, so dimensions keep their on-screen size at any zoom.
             Dim dim1 As New Dimension(String.Empty, project.Building.ActiveFloor, line.FromPoint, line.ToPoint, document.ActiveLayOut.PixelSize * 25, Color.Gray, String.Empty, 2, document.ActiveLayOut.PixelSize * 15)
-            Return dim1.GetSketch(document).Figures
+            Return dim1.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures
 
         End Function
 
@@ -334,7 +334,7 @@ Namespace Tools.FloorHeating
                     }
                     ' Each piece's vertexes are reordered relative to the original circuit's first
                     ' vertex.
-                    Dim pt0 As New aPoint(circuit.CircuitPolyline.Vertexes.First, Nothing, aPoint.PointType.PlottedPoint)
+                    Dim pt0 As New aPoint(circuit.CircuitPolyline.Vertexes.First, Nothing, aPoint.PointType.Undefined)
                     Dim newPart = FloorHeatingTool.GetReorderPolylineVertexes(pt0, poly)
                     Dim c2 As New UnderfloorCircuit(name, pr, circuit.FloorHeatingSystem, newPart, circuit.VA, circuit.PipePattern, circuit.Room, circuit.Floor, circuit.Elevation)
                     c.Changes.Add(UndoableChange.AddToList(c2, project.Building.Elements))

@@ -70,7 +70,7 @@ Namespace Products.Heating.Sketches
                 If TypeOf extraParameters Is RadiatorConnectionSettings Then
                     Dim m As RadiatorModel = Model
                     Dim rcs As RadiatorConnectionSettings = extraParameters
-                    m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                    m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                     m.ConnectionPort1.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                     m.ConnectionPort2.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                     ' Towel dryers show only ports 1 and 2. Every other radiator type also shows
@@ -87,17 +87,17 @@ Namespace Products.Heating.Sketches
                 End If
             ElseIf TypeOf Model Is DXAirConditionerInDoorUnitModel Then
                 Dim m As DXAirConditionerInDoorUnitModel = Model
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortIU_Liquid.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortIU_Gas.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is DXAirConditionerOutDoorUnitModel Then
                 Dim m As DXAirConditionerOutDoorUnitModel = Model
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortOU_Liquid.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortOU_Gas.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is DXAirConditionerSplitSystemModel Then
                 Dim m As DXAirConditionerSplitSystemModel = Model
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortOU_Liquid.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortOU_Gas.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
@@ -123,7 +123,7 @@ Namespace Products.Heating.Sketches
                 m.GetModel3DFigures(myDoc, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is FCUModel Then
                 Dim m As FCUModel = Model
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 m.ConnectionPortInlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortOutlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
@@ -136,7 +136,7 @@ Namespace Products.Heating.Sketches
             ElseIf TypeOf Model Is AirDiffuserModel Then
                 Dim m As AirDiffuserModel = Model
                 ' STOMIO_L is divided by 1000 before use. For example, 600 is passed as 0.6.
-                m.GetModel3DFigures(myDoc.vdDoc, m.STOMIO_L / 1000, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, m.STOMIO_L / 1000, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 If m.AirDiffuserTable.HasPlenumBox Then
                     ' All port arrows are gathered first and added in a single AddItems call. This
@@ -177,24 +177,24 @@ Namespace Products.Heating.Sketches
                 End If
             ElseIf TypeOf Model Is GasBoilerModel Then
                 Dim m As GasBoilerModel = Model
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortHeatingWaterInlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortHeatingWaterOutlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is HeatBoilerModel Then
                 Dim m As HeatBoilerModel = Model
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortFuelOilIn.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortWaterOutlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is DHWBoilerModel Then
                 Dim m As DHWBoilerModel = Model
                 ' DHW boilers, buffer tanks and floor heating plates are drawn without port
                 ' arrows.
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is BufferTankModel Then
                 Dim m As BufferTankModel = Model
                 ' Buffer tanks use an orange body, unlike the light-gray default of the other
                 ' products.
-                m.GetModel3DFigures(myDoc.vdDoc, Color.Orange, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.Orange, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is UFHPlateModel Then
                 Dim m As UFHPlateModel = Model
                 m.GetModel3DFigures(myDoc.vdDoc, Color.Blue, Color.DarkGray, VdConstLayer.NormalLt, RenderMode).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
