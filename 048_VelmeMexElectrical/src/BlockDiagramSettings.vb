@@ -23,7 +23,7 @@ Public Class BlockDiagramSettings
     ''' PaperSize. The two enums are linked only through the stored integer, so their numeric
     ''' values must stay aligned.
     ''' </summary>
-    Private _PageSize As New VelmeMex.DataTypes.TInteger(enum_NormalSize.A_2002_420x594, "", "", , , 1, "", "", True, "Cat_PaperSize")                          'PageSize
+    Private _PageSize As New VelmeMex.DataTypes.TInteger(VelmeMex.Drawings.Constants.PaperSize.A2, "", "", , , 1, "", "", True, "Cat_PaperSize")                          'PageSize
     Private _AddPageBorder As New VelmeMex.DataTypes.TBoolean(False, True, "", "", "Cat_PaperSize", PropertyType:=VelmeMex.DataTypes.SchemaInfo.PropType.YesOrNo)          'AddPageBorder
     ''' <summary>
     ''' PageWidth and PageHeight are built with Cat_CustomPaperSize, while the paper-size choice

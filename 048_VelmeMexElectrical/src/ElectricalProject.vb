@@ -1379,7 +1379,7 @@ Public Class ElectricalProject
         Dim upgradedProject = DirectCast(deserializer.DeserializeFromXml(projectFile, ""), ElectricalProject)
         upgradedProject.Building.ViewSettings.ThermalBridges3D = False
         upgradedProject.Initialize()
-        Dim progressForm As New WaitForm("Project Upgrade", "", WaitForm.WaitImages.Upgrade, 0)
+        Dim progressForm As New WaitForm("Project Upgrade", "", WaitForm.WaitImages.Wait, 0)
         progressForm.Show()
         Dim pinakes = upgradedProject.PPCNode.GetSubPinakesRecursive
         Dim counter As Integer = 1
@@ -1411,7 +1411,7 @@ Public Class ElectricalProject
         Dim upgradedProject = DirectCast(deserializer.DeserializeFromXml(projectFile, ""), ElectricalProject)
         upgradedProject.Building.ViewSettings.ThermalBridges3D = False
         upgradedProject.Initialize()
-        Dim progressForm As New WaitForm("Project Upgrade", "", WaitForm.WaitImages.Upgrade, 0)
+        Dim progressForm As New WaitForm("Project Upgrade", "", WaitForm.WaitImages.Wait, 0)
         progressForm.Show()
         Dim pinakes = upgradedProject.PPCNode.GetSubPinakesRecursive
         For Each pin In pinakes
@@ -1853,7 +1853,7 @@ Public Class ElectricalProject
     ''' </summary>
     Public Function GetReportsDate() As Nullable(Of Date)
         Dim Dates As New Dictionary(Of ReportsDate, Nullable(Of Date))
-        Dates.Add(ReportsDate.Today, DateTime.Now)
+        Dates.Add(ReportsDate.Current, DateTime.Now)
         Dates.Add(ReportsDate.None, Nothing)
         Dates.Add(ReportsDate.Custom, ReportSettings.CustomDate)
         Return Dates(ReportSettings.ReportsDateType)

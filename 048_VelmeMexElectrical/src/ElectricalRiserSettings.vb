@@ -192,6 +192,10 @@ Public Class ElectricalRiserSettings
             _dy_Floor_BoxTop.Value = value
         End Set
     End Property
+    ''' <summary>
+    ''' How the lines from a board to the boards it feeds are drawn.
+    ''' </summary>
+    Public Property ConnectorLinesType As ConnectorLinesType = ConnectorLinesType.Diagonal
     Public Property dy_BoxTop_cable As Double
         Get
             Return _dy_BoxTop_cable.Value

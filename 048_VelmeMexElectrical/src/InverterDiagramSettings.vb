@@ -16,7 +16,7 @@ Public Class InverterDiagramSettings
     ''' The initial value is a member of enum_LongSize, but the PaperSizeIndex property exposes
     ''' PaperSize. The stored integer is the only link between the two enums.
     ''' </summary>
-    Private _PaperSizeIndex As New VelmeMex.DataTypes.TInteger(enum_LongSize.A_3002_594x841, "", "", , , 1)                          'PaperSizeIndex
+    Private _PaperSizeIndex As New VelmeMex.DataTypes.TInteger(VelmeMex.Drawings.Constants.PaperSize.A1, "", "", , , 1)                          'PaperSizeIndex
     ''' <summary>
     ''' PaperHeightFromUser and PaperWidthFromUser are stored apart from PaperSizeIndex. Nothing
     ''' in this class keeps them consistent with the chosen size.

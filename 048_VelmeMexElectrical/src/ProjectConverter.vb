@@ -115,7 +115,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
 
         ' On a name clash the same name gets a timestamp with underscores. Its parts are not
         ' zero-padded, and it still contains spaces.
-        If IO.File.Exists(fileName) Then fileName = exportFolder & "\" & RemoveBadCharactersFromFileName(project.Code) & "_" & RemoveBadCharactersFromFileName(project.Description) & "_" & TimeStamp(True) & _FileExt
+        If System.IO.File.Exists(fileName) Then fileName = exportFolder & "\" & RemoveBadCharactersFromFileName(project.Code) & "_" & RemoveBadCharactersFromFileName(project.Description) & "_" & TimeStamp(True) & _FileExt
 
         Dim resSave As Projects.Project.SaveProjectResult
 
@@ -199,13 +199,13 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
         For Each Row As DataRow In levelTable.Rows
             Dim floor As New Architectural.Elements.Floor(Row("Level_Name").ToString, CSng(Row("Elevation")), NewProject.Building)
 
-            Dim drawing As New Architectural.Elements.FloorPlan(Row("DrawingFileName").ToString, floor, Nothing, Architectural.Elements.FloorPlan.FloorPlanAssociationType.Drawing, "")
+            Dim drawing As New Architectural.Elements.FloorPlan(Row("DrawingFileName").ToString, floor, Nothing, Architectural.Elements.FloorPlan.FloorPlanAssociationType.Linked, "")
             NewProject.Building.Elements.Add(drawing)
 
             NewProject.Building.Floors.Add(floor)
         Next
 
-        NewProject.Building.Floors.Sort("Elevation DESC", System.ComponentModel.ListSortDirection.Ascending)
+        CType(NewProject.Building.Floors, TSystem.ComponentModel.ExtendedList(Of Architectural.Elements.Floor)).Sort("Elevation", System.ComponentModel.ListSortDirection.Descending)
 
         ' The first floor in the sorted list gets a fixed height of 3. Each later floor gets the
         ' elevation of the floor before it minus its own. For example, elevations 7.2, 3.5, 0 give
@@ -567,9 +567,9 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
                         ' The same is done for the grounding cable.
                         Dim nCableID As Integer = CorrectCableID(CInt(oRowView.Item("NEW_CABLEID")))
                         Dim incomerPoles As Integer = 1
-                        Dim oCable As VelmeMex.Electrical.Elements.Cable = Cables.SharedLib()(nCableID)
+                        Dim oCable As VelmeMex.Electrical.Libraries.Cable = Cables.SharedLib()(nCableID)
 
-                        Dim oGroundingCable As VelmeMex.Electrical.Elements.Cable = Nothing
+                        Dim oGroundingCable As VelmeMex.Electrical.Libraries.Cable = Nothing
 
                         Dim incomerTypeID As Integer = 1
 
@@ -738,8 +738,8 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
 
             Dim nCableID As Integer = CorrectCableID(CInt(oRowView.Item("NEW_CABLE_ID")))
             Dim Poles As Integer = 1
-            Dim oCable As VelmeMex.Electrical.Elements.Cable = Cables.SharedLib()(nCableID)
-            Dim oGroundingCable As VelmeMex.Electrical.Elements.Cable = Nothing
+            Dim oCable As VelmeMex.Electrical.Libraries.Cable = Cables.SharedLib()(nCableID)
+            Dim oGroundingCable As VelmeMex.Electrical.Libraries.Cable = Nothing
             Dim incomerCableType As Integer = 1
 
             ' This is the same cable fallback as for the incomer. The poles stay 1 when the cable

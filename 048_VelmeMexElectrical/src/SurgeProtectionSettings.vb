@@ -266,7 +266,7 @@ Public Class SurgeProtectionSettings : Implements ISerializable, _
 	''' </summary>
 	ReadOnly Property f_env() As Double
 		Get
-			If Me.EnviromentalFactorEnum = Settings.EnviromentalFactor.Normal Then
+			If Me.EnviromentalFactorEnum = Settings.EnviromentalFactor.SemiUrbanEnvironment Then
 				Return 85
 			Else
 				Return 850

@@ -189,13 +189,13 @@ Partial Class HeatingProject
     ' lights and people ones to 0.
     If Me.Schedules.Count = 0 Then  ' Δημιουργώ τα βασικά χρονοπρογράμματα
       Dim basicSchedule = New Schedule With {.Name = SimpleLocalization.L("Miscellaneous Schedule", "Χρονοπρόγραμμα συσκευών"), .Project = Me}
-      Enumerable.Range(1, 24).ToList().ForEach(Sub(h) basicSchedule.Items.Add(New ScheduleItem(h, 1)))
+      Enumerable.Range(1, 24).ToList().ForEach(Sub(h) basicSchedule.HourPercents.Add(h, 1))
       Me.Schedules.Add(basicSchedule)
       Dim lightsSchedule = New Schedule With {.Name = SimpleLocalization.L("Lights Schedule", "Χρονοπρόγραμμα φωτισμού"), .Project = Me}
-      Enumerable.Range(1, 24).ToList().ForEach(Sub(h) lightsSchedule.Items.Add(New ScheduleItem(h, 0)))
+      Enumerable.Range(1, 24).ToList().ForEach(Sub(h) lightsSchedule.HourPercents.Add(h, 0))
       Me.Schedules.Add(lightsSchedule)
       Dim peopleSchedule = New Schedule With {.Name = SimpleLocalization.L("People Schedule", "Χρονοπρόγραμμα ανθρώπων"), .Project = Me}
-      Enumerable.Range(1, 24).ToList().ForEach(Sub(h) peopleSchedule.Items.Add(New ScheduleItem(h, 0)))
+      Enumerable.Range(1, 24).ToList().ForEach(Sub(h) peopleSchedule.HourPercents.Add(h, 0))
       Me.Schedules.Add(peopleSchedule)
     End If
   End Sub

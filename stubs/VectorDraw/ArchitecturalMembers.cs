@@ -355,7 +355,7 @@ namespace VectorDraw.Professional.vdFigures
 {
     public partial class vdText
     {
-        public vdText(vdDocument doc, string text, gPoint insertion, double height, VdConstHorJust hor, VdConstVerJust ver, vdTextStyle style)
+        public vdText(vdDocument doc, string text, gPoint insertion, double height, VdConstHorJust hor = VdConstHorJust.VdTextHorLeft, VdConstVerJust ver = VdConstVerJust.VdTextVerBaseLine, vdTextStyle style = null)
             : this(doc, text, insertion, height)
         {
             HorJustify = hor;

@@ -552,7 +552,7 @@ namespace VectorDraw.Professional.vdFigures
     {
         public vdRect() { }
         public vdRect(vdDocument doc) { SetUnRegisterDocument(doc); setDocumentDefaults(); }
-        public vdRect(vdDocument doc, gPoint insertionPoint, double width, double height, double rotation) : this(doc)
+        public vdRect(vdDocument doc, gPoint insertionPoint, double width, double height, double rotation = 0) : this(doc)
         { InsertionPoint = new gPoint(insertionPoint); Width = width; Height = height; Rotation = rotation; }
         public gPoint InsertionPoint { get; set; } = new gPoint();
         public double Width { get; set; }

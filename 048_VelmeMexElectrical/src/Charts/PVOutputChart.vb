@@ -18,7 +18,7 @@ Public Class PVOutputChart
         Dim dataPoints As List(Of Point) = output.Select(Function(kvp) New Point(kvp.Key, kvp.Value)).ToList()
         Dim yMax = GetYMax(dataPoints)
         Dim c As New PVOutputChart(yMax)
-        c.AddPolyline(New VelmeMex.Geometry.Polyline(dataPoints), String.Empty, Color.Blue, VelmeMex.Drawings.Constants.LineTypes.Lines_Continuous)
+        c.AddPolyline(New VelmeMex.Geometry.Polyline(dataPoints), String.Empty, Color.Blue, VelmeMex.Drawings.Constants.LineTypes.SOLID)
         Return c
     End Function
 

@@ -14,7 +14,7 @@ Public Class BusBar
   Private _Phases As New TInteger(3, , , 1, 3, 2, , "Αριθμός φάσεων (1 ή 3)", True, )
   Private _PhaseNo As New TInteger(1, , , , , 1, , , True, )
   Private _Standard As New TInteger(0, , , , , 1, , , True, )
-  Private _InUser As New TDoubleU(10, VelmeMex.DataTypes.SchemaEnums.Ampere, , "N1", , , 1, "In_USER", "Ρεύμα προστατευτικής διάταξης σε Α που ορίζει ο χρήστης", True, , , False)
+  Private _InUser As New TDoubleU(10, Global.VelmeMex.Units.Current.A, , "N1", , , 1, "In_USER", "Ρεύμα προστατευτικής διάταξης σε Α που ορίζει ο χρήστης", True, , , False)
   Private _InManuallyFlag As New TBoolean(False, True, , )
   Private _ImaxSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0,, "N1",,, 1,,,,, VelmeMex.DataTypes.SchemaInfo.PropType.DoNotStore,, )
 #End Region

@@ -570,7 +570,7 @@ Namespace Elements
         ''' CInt must hold a character: Mid past the end returns "", and converting "" throws
         ''' InvalidCastException.
         ''' </summary>
-        Public Shared Function FromString(ByVal GroupingStr As String, ByVal libCable As Cable, ByVal libCablePEN As Cable) As Grouping
+        Public Shared Function FromString(ByVal GroupingStr As String, ByVal libCable As Libraries.Cable, ByVal libCablePEN As Libraries.Cable) As Grouping
 
             ' Remove Invalid Grouping Strings
             GroupingStr = FixInvalidGrouping(GroupingStr)

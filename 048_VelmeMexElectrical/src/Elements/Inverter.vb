@@ -621,7 +621,7 @@ Public Class Inverter
   Public ReadOnly Property Topology As PVInverterTable.Topologies
     Get
       ' Without a model the topology reads as Transformer.
-      If Me.Model Is Nothing Then Return PVInverterTable.Topologies.Transformer
+      If Me.Model Is Nothing Then Return PVInverterTable.Topologies.TransformerIsolated
       Return Me.Model.PVInverterTable.Topology
     End Get
   End Property

@@ -628,7 +628,7 @@ Namespace Elements
                     Dim cir = CType(f, vdCircle)
                     ' Z is set to 0, so the anchors lie in plan even when the matrix has lifted
                     ' the figures by elevation.
-                    Dim p = New Point(cir.Center.x, cir.Center.y, 0, level:=-1, index:=-1)
+                    Dim p = New Point(cir.Center.x, cir.Center.y, 0)
                     Dim a = New Architectural.Elements.aPoint(p, Me, Architectural.Elements.aPoint.PointType.PhotoVoltaicsConnection)
                     ' The circle tooltip holds a string GUID. It is replaced by that string's name
                     ' when a project string matches, and otherwise the raw tooltip is kept.

@@ -582,7 +582,7 @@ Namespace Elements
 		''' they stand, so each sub-board has to be calculated before its parent. With lRecursevily
 		''' set, every ancestor board is then recalculated in turn, from this board upward.
 		''' </summary>
-		Public Sub CalculatekWAndIncomerCable(ByVal lRecursevily As Boolean)
+		Public Sub CalculatekWAndIncomerCable(Optional ByVal lRecursevily As Boolean = True)
 			Dim sumkW As Double, sumkVAr As Double
 			Dim phaseLoads As New Dictionary(Of Char, Double)
 			phaseLoads.Add("R"c, 0)

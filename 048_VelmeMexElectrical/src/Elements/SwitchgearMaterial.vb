@@ -1209,7 +1209,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
                              OrElse Me.LibMaterial.ApplicationField = Material.ApplicationsField.EIBShutterOutput) Then Return eoLst
 
                 Dim eo As New EstimateOfQuantities.Item(Me.Attribute1, Me.Name, strNominalValue, Me.LibMaterial.Multiplier, -1, Me.AtheNo, objLibEoQMaterial, strLibEoQMaterialDetailGUID)
-                eo.NominalValueUnit = DataTypes.UnitConversion.XmlFixedUnitTypes.u_Length_mm_4101
+                eo.NominalValueUnit = Global.VelmeMex.Units.Dimensions.mm
                 eoLst.Add(eo)
 
                 'Check if there are accessories

@@ -313,9 +313,9 @@ Namespace Products
             ' Sketch mode gets no caps and every other mode, shaded included, gets filled caps.
             Dim extrude_Style As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.No
             Select Case RenderMode
-                Case ViewTypes3D.SketchiesEtoimes
+                Case ViewTypes3D.Wireframe
                     extrude_Style = CommonSketches.KapakiaStyles.No
-                Case ViewTypes3D.ShadedEtoimes
+                Case ViewTypes3D.Render
                     extrude_Style = CommonSketches.KapakiaStyles.Faces
                 Case Else
                     extrude_Style = CommonSketches.KapakiaStyles.Faces

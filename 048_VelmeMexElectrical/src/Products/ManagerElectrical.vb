@@ -208,7 +208,7 @@ Namespace Products
         Public Function FindMotor(phases As Integer, rvoltage As Integer,
                                      Optional tables As IEnumerable(Of ModelTable) = Nothing) As ElectricMotorTable
             ' When tables is Nothing, the search runs over the cached motor library.
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.ElectricMotors).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.ElectricMotors, VelmeMex.Libraries.LibraryType.Application).Tables
 
             Dim tbl As ElectricMotorTable = Nothing
             ' The typed loop variable casts each element, so a table of another type throws
@@ -229,7 +229,7 @@ Namespace Products
         Public Function FindDieselGenerator(phases As Integer,
                                      Optional tables As IEnumerable(Of ModelTable) = Nothing) As DieselGeneratorTable
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.DieselGeneratorSets).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.DieselGeneratorSets, VelmeMex.Libraries.LibraryType.Application).Tables
 
             Dim tbl As DieselGeneratorTable = Nothing
             ' Matches on phases only and returns the first such table, or Nothing.
@@ -250,7 +250,7 @@ Namespace Products
                                 phases As Integer,
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers, VelmeMex.Libraries.LibraryType.Application).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -267,7 +267,7 @@ Namespace Products
         Public Function GetLowVoltageTransformers(
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers, VelmeMex.Libraries.LibraryType.Application).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -283,7 +283,7 @@ Namespace Products
         Public Function GetMediumVolatgeTransformers(
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers, VelmeMex.Libraries.LibraryType.Application).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -302,7 +302,7 @@ Namespace Products
                                 transformerType As TransformerTable.InsulationTypes,
                                 Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of TransformerTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.Transformers, VelmeMex.Libraries.LibraryType.Application).Tables
 
             Dim tbl As New ExtendedList(Of TransformerTable)
             For Each m As TransformerTable In tables
@@ -319,7 +319,7 @@ Namespace Products
                                     phases As Integer,
                                     Optional tables As IEnumerable(Of ModelTable) = Nothing) As ExtendedList(Of UPSTable)
 
-            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.UninteruptedPowerSupplies).Tables
+            If tables Is Nothing Then tables = GetCachedLibrary(VelmeMex.Products.Categories.UninteruptedPowerSupplies, VelmeMex.Libraries.LibraryType.Application).Tables
 
             Dim tbl As New ExtendedList(Of UPSTable)
             For Each m As UPSTable In tables

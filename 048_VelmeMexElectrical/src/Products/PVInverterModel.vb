@@ -346,7 +346,7 @@ Public Class PVInverterModel
         Select Case RenderMode
             Case Drawings.ViewTypes3D.Wireframe
                 vd = KapakiaStyles.EmptyPolylines
-            Case Drawings.ViewTypes3D.Stylized
+            Case Drawings.ViewTypes3D.Hide
                 vd = KapakiaStyles.HatchedPolylines
             ' Any render mode other than Wireframe or Stylized is drawn shaded.
             Case Else

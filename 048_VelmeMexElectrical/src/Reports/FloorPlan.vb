@@ -100,7 +100,7 @@ Public Class FloorPlan
     Private Shared _showFloorPlanSettingsWarning As Boolean = True
     Private Sub ShowFloorPlanSettingsWarning()
         If _showFloorPlanSettingsWarning AndAlso _floor.PrintSettings.NeverSetBefore Then
-            Dim frm As New Applications.WindowsForms.frmDialogWithCheck(_Strings.LocalizedString("SettingsTitle"), _Strings.LocalizedString("SettingsMsg").Replace("@", _floor.Name), Applications.WindowsForms.frmDialogWithCheck.Icons.Warning)
+            Dim frm As New Applications.WindowsForms.frmDialogWithCheck(_Strings.LocalizedString("SettingsTitle"), _Strings.LocalizedString("SettingsMsg").Replace("@", _floor.Name), Applications.WindowsForms.frmDialogWithCheck.Icons.Exclamation)
             ' In unit tests the dialog is not shown, and the checkbox keeps its initial state.
             If Not UnitTestsUtil.InUnitTests Then frm.ShowDialog()
             If frm.checkDontShowAgain.Checked Then _showFloorPlanSettingsWarning = False
@@ -130,14 +130,14 @@ Public Class FloorPlan
     ''' </summary>
     Public Function GetFormBlock(formLayerName As String, formAttributeValues As Dictionary(Of String, String)) As vdInsert
         Select Case _floor.PrintSettings.Form.Type
-            Case VelmeMex.Drawings.Printing.FormFile.FormTypes.File
+            Case VelmeMex.Drawings.Printing.FormFile.FormTypes.AbsolutePath
                 If File.Exists(_floor.PrintSettings.Form.FilePath) Then
                     Return vdUtil.Blocks.AddBlockFromFileAndInsert(_dc.Document, _floor.PrintSettings.Form.FilePath, New gPoint(0, 0), 0, 1, formLayerName, "", formAttributeValues)
                 End If
-            Case VelmeMex.Drawings.Printing.FormFile.FormTypes.Template
+            Case VelmeMex.Drawings.Printing.FormFile.FormTypes.Embedded
                 Dim TemplateDC As New vdDocumentComponent
                 Return Blocks.AddBlockFromDocument(_dc.Document, TemplateDC.Document, New gPoint(0, 0), 0, 1, formLayerName, "", formAttributeValues)
-            Case VelmeMex.Drawings.Printing.FormFile.FormTypes.StandardFile
+            Case VelmeMex.Drawings.Printing.FormFile.FormTypes.SetupDeployed
                 ' Standard forms are looked up by name under the "drawingforms" folder of the
                 ' startup path.
                 Dim filepath As String = Application.Current.Folders.StartupPath({"drawingforms", _floor.PrintSettings.Form.FilePath})

@@ -64,7 +64,7 @@ Namespace Reports
 
 
 				Content.Add(GetHeaderTable(p))
-				Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.RTF_Default))
+				Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))
 				Content.Add(GetBodyTable(p))
 
 				' A page break goes only between boards, never after the last one. Boards are

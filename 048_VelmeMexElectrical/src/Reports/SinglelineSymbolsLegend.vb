@@ -114,7 +114,7 @@ Namespace Reports
             Me.Content.Clear()
             Me.Content.Add(New Bookmark($"{_Project.FullName} , {Me.Title}", _Doc.GetStyle(Style.StyleType.Bookmark)))
 
-            Dim paths = _sketcher.SaveSymbolsLegendToFiles(_SymbolsToDocument, _Project, ".pdf", Drawings.Constants.AutoCADVersions.AutoCAD2013)
+            Dim paths = _sketcher.SaveSymbolsLegendToFiles(_SymbolsToDocument, _Project, ".pdf", Drawings.Constants.AutoCADVersions.DWG2013)
 
             For Each path As String In paths
                 Me.Content.Add(New PDFPage(path, 1, 0.0F, 100.0F))

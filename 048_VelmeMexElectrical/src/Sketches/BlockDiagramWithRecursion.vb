@@ -301,7 +301,7 @@ Public Class BlockDiagramWithRecursion
                 Drawings.Printing.FormFile.AddForm(Document.vdDoc, _BDS.PageSize, fa, _Project.ReportSettings.Logo)
                 ' This reads the bounding box of the whole document. It gives the form size only
                 ' because DrawBlockDiagram has cleared all entities before this runs.
-                Dim bb As VelmeMex.Geometry.Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
+                Dim bb As VectorDraw.Geometry.Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
                 FormW = bb.Width
                 FormH = bb.Height
 
@@ -332,7 +332,7 @@ Public Class BlockDiagramWithRecursion
         modelparams.TextHeight2 = TextH3
         modelparams.HorizontalClearance = Dx
         modelparams.VerticalClearance = Dy
-        modelparams.ConnectorLinesType = ConnectorLinesType.ToCentreUp
+        modelparams.ConnectorLinesType = ConnectorLinesType.Straight
         modelparams.TextGetter = Function(n As DistributionNode) n.ShortName
         modelparams.FloorNameGetter = Function(n As DistributionNode) n.FloorName
 
@@ -478,7 +478,7 @@ Public Class BlockDiagramWithRecursion
         Dim t1 As Point = tl.PolarDown(_BDS.IncomerHeight).PolarRight(BusbarHorizontalOverflow)
         Dim t2 As Point = t1.PolarRight(itemdata.Width - 2 * BusbarHorizontalOverflow)
 
-        Dim pl As vdPolyline = Document.CreatePline(True, PenColors.White, 0, "0", {tl.TogPoint, tr.TogPoint, br.TogPoint, bl.TogPoint}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, True, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, "")
+        Dim pl As vdPolyline = Document.CreatePline(True, PenColors.White, 0, "0", {tl.TogPoint, tr.TogPoint, br.TogPoint, bl.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, True, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, "")
         pl.FilletRadius(3)
         fg.AddFigure(pl)
 
@@ -632,7 +632,7 @@ Public Class BlockDiagramWithRecursion
             Dim ptext As gPoint = pArrowEnd.Polar(3 * Math.PI / 2, TextH3 * 2)
 
             fg.AddFigure(Document.CreateLine(True, PenColors.Yellow, 0, "0", p0, pArrowEnd, Global.VelmeMex.Drawings.Constants.LineTypes.Solid))
-            fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {pLineEnd, pArrowEnd, pTriangleEnd}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, False, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, ""))
+            fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {pLineEnd, pArrowEnd, pTriangleEnd}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, ""))
             Dim s As String = $"{_Strings.LocalizedString("ToTransformer")}: {trafo.ShortName}{vbCrLf}{_Strings.LocalizedString("ToSwitchBoard")}: {trafo.Pinakas.ShortName}"
             fg.AddFigure(Document.CreateMultilineText(True, s, ptext, TextH3, BoxW, 0, PenColors.Yellow, VectorDraw.Professional.Constants.VdConstHorJust.VdTextJustCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextJustBaseLine, "0"))
             Exit Sub
@@ -694,7 +694,7 @@ Public Class BlockDiagramWithRecursion
                         Dim t2 As Point = t1.Polar(0, BoxH / 4)
                         Dim ptext As Point = pp.Polar(Math.PI / 2, BoxH / 8 + TextH3)
                         Dim s1 As String = $"{_Strings.LocalizedString("FromSwitchBoard")}: {tr.ParentNode.ShortName}"
-                        fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {t1.TogPoint, pp.TogPoint, t2.TogPoint}, Geometry.Polyline.ClosedFlagArgument.ClosedPolyline, False, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, ""))
+                        fg.AddFigure(Document.CreatePline(True, PenColors.Yellow, 0, "0", {t1.TogPoint, pp.TogPoint, t2.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Global.VelmeMex.Drawings.Constants.LineTypes.Solid, 1, ""))
                         fg.AddFigure(Document.CreateMultilineText(True, s1, ptext.TogPoint, TextH3, BoxW, 0, PenColors.Yellow, VectorDraw.Professional.Constants.VdConstHorJust.VdTextJustCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextJustBottom, "0"))
                     End If
                 Case src.GetType Is GetType(Inverter)
@@ -970,7 +970,7 @@ Public Class BlockDiagramWithRecursion
         Next
 
 
-        Dim bb As VelmeMex.Geometry.Box = Document.GetBoundingBox()
+        Dim bb As VectorDraw.Geometry.Box = Document.GetBoundingBox()
         ' All string cables end on one vertical line DistanceDx3 right of the widest string.
         Dim maxStringWidth As Double = bb.Right + _IDS.DistanceDx3
         ' With 3 strings, ModuleHeight 10 and DistanceDy3 5, this is 4.5 × 10 + 2 × 5 = 55. The
@@ -1066,7 +1066,7 @@ Public Class BlockDiagramWithRecursion
 
         Next
 
-        Dim bb As VelmeMex.Geometry.Box = Document.GetBoundingBox()
+        Dim bb As VectorDraw.Geometry.Box = Document.GetBoundingBox()
         Dim maxStringWidth As Double = bb.Right + _IDS.DistanceDx3
         ' All MPPT blocks share one height based on InputsPerMPPT. For an MPPT with exactly
         ' InputsPerMPPT = k strings, the strings move down (k - 1)(ModuleHeight + DistanceDy3) +

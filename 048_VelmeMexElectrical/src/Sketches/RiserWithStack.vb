@@ -358,11 +358,11 @@ Namespace Sketches
                 Dim Line1 As vdLine = Document.CreateLine(True, Global.VelmeMex.Drawings.Constants.PenColors.RED, 0, "0", FirstLine1End1, FirstLine1End2)
                 fg.AddFigure(Line1)
                 '---- 2. Add Arc
-                Dim Arc1 As vdPolyline = Document.CreatePline(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.RED, Dimensions:=0, Layer:="0", pnt:={P1S2Arc1End1, FirstLine1End2, P1S2Arc1End2})
+                Dim Arc1 As vdPolyline = Document.CreatePline(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.RED, PenWidth:=0, Layer:="0", Points:={P1S2Arc1End1, FirstLine1End2, P1S2Arc1End2})
                 fg.AddFigure(Arc1)
                 '----- 3. Add Text
                 Dim RatioTextContent As String = _Strings.LocalizedString("ToTransformerSet") & ": " & trafo.ShortName & vbCrLf & _Strings.LocalizedString("ToDistributionSwitchBoard") & ": " & trafo.Pinakas.ShortName
-                Dim RatioText As vdMText = Document.CreateMultilineText(True, RatioTextContent, RatioTextLoc, TextH3, BoxW, , Global.VelmeMex.Drawings.Constants.PenColors.RED)
+                Dim RatioText As vdMText = Document.CreateMultilineText(True, RatioTextContent, RatioTextLoc, TextH3, BoxW, 0, Global.VelmeMex.Drawings.Constants.PenColors.RED)
                 fg.AddFigure(RatioText)
             Else
                 Dim tags As New Dictionary(Of String, String) From {
@@ -574,7 +574,7 @@ Namespace Sketches
                     FormFile.AddForm(Document.vdDoc, _ERS.PageSize, fa, _Project.ReportSettings.Logo)
                     ' The form is drawn just after ClearEntities and before anything else, so this
                     ' bounding box holds only the form.
-                    Dim bb As VelmeMex.Geometry.Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
+                    Dim bb As VectorDraw.Geometry.Box = vdUtil.Documents.GetBoundingBox(Document.vdDoc, False)
                     FormW = bb.Width
                     FormH = bb.Height
             End Select
@@ -589,7 +589,7 @@ Namespace Sketches
             ' order. With 20 and 40 the lines sit at 20, 60 and 100. A floor listed twice makes
             ' Add throw.
             For Each fl As Floor In _Project.Building.Floors_SortedByElevation
-                Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.ByLayer, wl:=1, Layer:="EPIPEDA", p1:=StartPoint, p2:=EndPoint)
+                Document.CreateLine(en:=True, vdColor:=Global.VelmeMex.Drawings.Constants.PenColors.ByLayer, Dimensions:=1, Layer:="EPIPEDA", p1:=StartPoint, p2:=EndPoint)
                 ' The name is right-justified 1 above the line's start, so it ends where the line
                 ' begins.
                 Document.CreateText(True, fl.NameAndElevation, StartPoint.Polar(Math.PI * 0.5, 1), _ERS.LevelNameTextHeight, 0, Global.VelmeMex.Drawings.Constants.PenColors.ByLayer, VectorDraw.Professional.Constants.VdConstHorJust.vdHorRight, VectorDraw.Professional.Constants.VdConstVerJust.vdVerCentered, "EPIPEDA")

@@ -228,7 +228,7 @@ Namespace Sketches
                     Dim ptBl As VelmeMex.Geometry.Point = vdUtil.Figures.GetAttributeDefPoint(formListEntities, "LOGO_BOTTOM_LEFT")
                     Dim ptTr As VelmeMex.Geometry.Point = vdUtil.Figures.GetAttributeDefPoint(formListEntities, "LOGO_TOP_RIGHT")
                     Dim boxLogo As New VelmeMex.Geometry.Box(ptBl, ptTr)
-                    vdUtil.Documents.AddImage(dc.Document, Project.ReportSettings.Logo, boxLogo)
+                    Dim logoDocument As New VelmeMex.Drawings.Document(dc.Document) : logoDocument.AddImage(Project.ReportSettings.Logo, boxLogo)
                 End If
             End If
         End Sub

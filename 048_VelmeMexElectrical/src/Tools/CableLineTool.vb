@@ -605,7 +605,7 @@ Class CableLineTool
             ' When no segment matched, index passes the last vertex and the new vertex goes to
             ' position 0.
             If index > Cable.Polyline.Vertexes.Count - 1 Then index = 0
-            Changes.Add(UndoableChange.AddToList(New Vertex(pt.X, pt.Y), Cable.Polyline.Vertexes, index))
+            Changes.Add(UndoableChange.AddToList(New Vertex(pt.X, pt.Y), Cable.Polyline.Vertexes, index:=index))
             Changes(0).ElementModified = Cable
             _Project.Building.ActiveFloor.SetSelected(New List(Of Element) From {Cable})
             Dim Command As New ArchElementCommand(Changes, "")

@@ -348,11 +348,11 @@ Partial Public Class ElectricalTools
         combo.Value = selectedDay
         Return combo
     End Function
-    Public Property ProjectTree As TreeView Implements IEditingTools.ProjectTree
+    Public Property ProjectTree As System.Windows.Forms.TreeView Implements IEditingTools.ProjectTree
         Get
             Return _ProjectTree
         End Get
-        Set(value As TreeView)
+        Set(value As System.Windows.Forms.TreeView)
             _ProjectTree = value
         End Set
     End Property

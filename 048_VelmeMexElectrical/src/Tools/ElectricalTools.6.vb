@@ -268,21 +268,21 @@ Namespace Tools
                     ' Legends without a floor are excluded first, because legend.Floor is used
                     ' below.
                     Dim DirtyLegends As IEnumerable(Of FloorLegend) =
-                            From legend As FloorLegend In Building.Legends.Where(Function(l) l.Floor IsNot Nothing).Distinct
+                            From legend As FloorLegend In Building.Floors.Select(Function(f) f.Legend).Where(Function(l) l.Floor IsNot Nothing).Distinct
                             Where legend.TargetNodes.Contains(nodeType)
                             Let objects As List(Of Object) = legend.GetLegendableObjects(nodeType)
                             Let changes As List(Of Object) = objects.Intersect(ChangedObjects).ToList
-                            Let FloorChanged As Boolean = changes.Select(Function(do_) CType(do_, ITakesFloorLegend).Floor).Intersect(legend.Floor.AndNext.AndPrevious).Count > 0
+                            Let FloorChanged As Boolean = changes.Select(Function(do_) CType(do_, VelmeMex.Architectural.Elements.Element).Floor).Intersect({legend.Floor, legend.Floor.FloorAbove, legend.Floor.FloorBelow}).Count > 0
                             Where FloorChanged OrElse changes.Count > 0
                             Select legend
 
                     For Each legend As FloorLegend In DirtyLegends 'query: resketch these legends
                         ' The Schedule sketch name with Nothing values requests a schedule
                         ' resketch of the legend.
-                        Dim c As New UndoableChange(legend, [Enum].GetName(GetType(SketchEnum), SketchEnum.Schedule), Nothing, Nothing, Nothing)
+                        Dim c As New UndoableChange(legend, "Schedule", Nothing, Nothing, Nothing)
                         ' Each legend is queued at most once, even if several changed objects hit
                         ' it.
-                        If Not res.Select(Function(ac) ac.DataObject).Contains(c.DataObject) Then res.AddUnique(c)
+                        If Not res.Select(Function(ac) ac.DataObject).Contains(c.DataObject) Then res.Add(c)
                     Next
                 End Sub)
 

@@ -43,7 +43,7 @@ Namespace Tools
 		Private frmBrowseSymbols As frmBrowseElectricalSymbols
 		Private WithEvents _ToolTip As Architectural.UI.Tooltip
 		Private _ActionDrawArgs As Object
-		Private WithEvents _ProjectTree As TreeView
+		Private WithEvents _ProjectTree As System.Windows.Forms.TreeView
 #End Region
 
 		Public ReadOnly Property ToolProperties() As Architectural.Tools.ToolProperties Implements Architectural.Tools.IEditingTools.ToolProperties

@@ -41,15 +41,15 @@ Public Class ElementCommand
     ''' <summary>
     ''' Leaves all before/after state Nothing.
     ''' </summary>
-    Public Sub New(ByVal Changes As List(Of VelmeMex.Undo.UndoableChange), ByVal Description As String)
+    Public Sub New(ByVal Changes As List(Of VelmeMex.Undo.UndoableChange), Optional ByVal Description As String = "")
         MyBase.New(Changes, Description)
     End Sub
     Public Sub New(ByVal Changes As List(Of VelmeMex.Undo.UndoableChange), ByVal Description As String,
                    ActiveNodeBeforeExecution As VelmeMex.Electrical.Elements.Base,
                    ActiveNodeAfterExecution As VelmeMex.Electrical.Elements.Base,
-                   ActiveBusbarElementBeforeExecution As VelmeMex.Electrical.Elements.BusbarElement,
-                   SelectedBusbarElementBeforeExecution As List(Of VelmeMex.Electrical.Elements.BusbarElement),
-                   ActiveBusbarElementAfterExecution As VelmeMex.Electrical.Elements.BusbarElement,
+                   Optional ActiveBusbarElementBeforeExecution As VelmeMex.Electrical.Elements.BusbarElement = Nothing,
+                   Optional SelectedBusbarElementBeforeExecution As List(Of VelmeMex.Electrical.Elements.BusbarElement) = Nothing,
+                   Optional ActiveBusbarElementAfterExecution As VelmeMex.Electrical.Elements.BusbarElement = Nothing,
                    Optional ByVal RecalculatePinakas As Boolean = False)
         MyBase.New(Changes, Description)
         Me.ActiveNodeBeforeExecution = ActiveNodeBeforeExecution

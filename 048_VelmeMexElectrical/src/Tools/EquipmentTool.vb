@@ -233,7 +233,7 @@ Friend Class EquipmentTool
         ' Point and LegendPoint are edited as separate X and Y sub-properties.
         If pg.Properties.ContainsKey("Point") Then
             With pg.Properties("Point")
-                .EditorType = EditorTypes.SubProperties
+                .EditorType = EditorTypes.SubObject
                 .Category = "Cat_Layout"
 
                 .AddSubProperties({"X", "Y"}, True)
@@ -242,7 +242,7 @@ Friend Class EquipmentTool
         End If
         If pg.Properties.ContainsKey("LegendPoint") Then
             With pg.Properties("LegendPoint")
-                .EditorType = EditorTypes.SubProperties
+                .EditorType = EditorTypes.SubObject
                 .Category = "Cat_LegendBox"
 
                 .AddSubProperties({"X", "Y"}, True)

@@ -146,7 +146,7 @@ Public Class PV_StringTool
 			With pg.Properties("Point")
 				.Category = "Cat_Layout"
 				.Name = _Strings.LocalizedString("InsertionPoint")
-				.EditorType = EditorTypes.Locator
+				.EditorType = EditorTypes.SubObject
 				.AddSubProperties({"X", "Y"}, True, False)
 			End With
 		End If
@@ -155,7 +155,7 @@ Public Class PV_StringTool
 		If pg.Properties.ContainsKey("ModelName") Then
 			With pg.Properties("ModelName")
 				.ButtonImage = VelmeMex.Imaging.Utils.GetImage("electrical\PV_String.png")
-				.EditorType = EditorTypes.XButton
+				.EditorType = EditorTypes.EditorButton
 			End With
 		End If
 
@@ -163,7 +163,7 @@ Public Class PV_StringTool
 		If pg.Properties.ContainsKey("ModelFamily") Then
 			With pg.Properties("ModelFamily")
 				.ButtonImage = VelmeMex.Imaging.Utils.GetImage("common\PDF.png")
-				.EditorType = EditorTypes.XButton
+				.EditorType = EditorTypes.EditorButton
 			End With
 		End If
 
@@ -607,7 +607,7 @@ Public Class PV_StringTool
 	End Function
 
 	Private Function GetMovePanelSnappedPoint() As aPoint
-		Return New aPoint(New PointSnapper(_project.Building, document, PointSnapper.Options.Parallel).
+		Return New aPoint(New PointSnapper(_project.Building, document, PointSnapper.Options.Standard).
 						TrySnapTo(GetAdjacentSnapPoints, True).Go.WithZ(0))
 	End Function
 

@@ -87,7 +87,7 @@ Namespace UI
                 extra.Add(New SelectivityFigure(SelectivityFigure.Types.ShortCircuitLine, New Geometry.Point(_TestCurrent, 0), $"Ia = {_TestCurrent:N0} A",
                                                 Drawings.Constants.LineTypes.Dashed, Color.Red, 0))
             End If
-            _Chart.Draw(DevicesToDraw(), extra, Legend.Placements.BottomOutsideRight, New Drawings.Document(VD.ActiveDocument), False, 0)
+            _Chart.Draw(DevicesToDraw(), extra, Legend.Placements.OutsideRight_TopAlignment, New Drawings.Document(VD.ActiveDocument), False, 0)
             VD.ActiveDocument.ZoomExtents()
             VD.ActiveDocument.Redraw(True)
         End Sub

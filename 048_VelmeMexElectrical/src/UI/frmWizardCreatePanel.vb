@@ -564,7 +564,7 @@ Public Class frmWizardCreatePanel
 
             ' All additions and property changes go into one command, so a single undo removes the
             ' whole wizard result.
-            Dim myCommand = New ElementCommand(UndoList, "wizard", ActivePinakas, ActivePinakas, Nothing, Nothing, Nothing, False)
+            Dim myCommand = New ElementCommand(UndoList, "wizard", ActivePinakas, ActivePinakas, Nothing, CType(Nothing, List(Of VelmeMex.Electrical.Elements.BusbarElement)), Nothing, False)
             myCommand.ReloadBusBarElements = True
             Return myCommand
         End Get
@@ -712,7 +712,7 @@ Public Class frmWizardCreatePanel
             'Redefine the ActivePinakas Simultanouity factors
             RedefineSimultaneityfactors(UndoList, ActivePinakas)
 
-            Dim myCommand = New ElementCommand(UndoList, "wizard", ActivePinakas, ActivePinakas, Nothing, Nothing, Nothing, False)
+            Dim myCommand = New ElementCommand(UndoList, "wizard", ActivePinakas, ActivePinakas, Nothing, CType(Nothing, List(Of VelmeMex.Electrical.Elements.BusbarElement)), Nothing, False)
             myCommand.ReloadBusBarElements = True
             Return myCommand
         End Get

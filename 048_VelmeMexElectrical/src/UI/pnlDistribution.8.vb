@@ -37,7 +37,7 @@ Partial Public Class pnlDistribution
         ' The material is removed and re-added in the same list at NewIndex. After execution it
         ' becomes the active material.
         changes.Add(UndoableChange.RemoveFromList(Material, Material.ItemWithMaterials.Materials))
-        changes.Add(UndoableChange.AddToList(Material, Material.ItemWithMaterials.Materials, , NewIndex))
+        changes.Add(UndoableChange.AddToList(Material, Material.ItemWithMaterials.Materials, index:=NewIndex))
         Dim cmd As New ElementCommand(changes, "", ActivePinakas, ActivePinakas, ActiveBusBarElement, SelectedBusBarElements, ActiveBusBarElement)
         cmd.SelectedBusBarElementAfterExecution = SelectedBusBarElements
         cmd.ReloadMaterials = True
@@ -80,7 +80,7 @@ Partial Public Class pnlDistribution
                     ' RemoveFromList reads extraSource.Pinakas while the list is built, before the
                     ' back-reference is cleared, so it still names the right owner.
                     changes.Add(New UndoableChange(extraSource, "Pinakas", Nothing, extraSource.Pinakas))
-                    changes.Add(UndoableChange.RemoveFromList(extraSource, extraSource.Pinakas.ExtraSources))
+                    changes.Add(UndoableChange.RemoveFromList(extraSource.Pinakas.GetExtraIncomerCircuit(extraSource), extraSource.Pinakas.ExtraIncomerCircuits))
                 Next
                 'do not remove if is main PPCNode
                 For Each pinakas In Project.PPCNode.GetSubPinakesRecursive

@@ -173,10 +173,10 @@ Partial Public Class pnlDistribution
 			End If
 
 			'Accessories
-			For Each l In ActiveMaterial.Accessories
+			For Each l As Elements.SwitchgearAccessory In ActiveMaterial.Accessories
 				MyChangesList.Add(Undo.UndoableChange.RemoveFromList(l, ActiveMaterial.Accessories))
 			Next
-			For Each l In MyNewData.Accessories
+			For Each l As Elements.SwitchgearAccessory In MyNewData.Accessories
 				MyChangesList.Add(Undo.UndoableChange.AddToList(l, ActiveMaterial.Accessories))
 			Next
 

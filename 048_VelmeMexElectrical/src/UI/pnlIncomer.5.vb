@@ -304,7 +304,7 @@ Partial Public Class pnlIncomer
         ' Only the first change of the command decides the refresh. Renaming and cable-number
         ' edits need no redraw, a building location change refreshes only the unbound controls,
         ' and anything else redraws the circuit.
-        If (cmd.Changes.Count) > 0 AndAlso cmd.Changes(0).ChangeType = UndoableChange.ChangeTypes.Change_Property_Value Then
+        If (cmd.Changes.Count) > 0 AndAlso cmd.Changes(0).ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue Then
             Select Case cmd.Changes(0).PropertyName.ToLowerInvariant
 
                 Case "name", "shortname", "type", "incomercircuit.cable.no"

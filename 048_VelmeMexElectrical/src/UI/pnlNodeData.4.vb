@@ -88,11 +88,11 @@ Partial Public Class pnlNodeData
         CbInstType.Items.Clear()
         ' Type and description combos hold plain strings, not XComboItem, so the selection gives
         ' back only the text.
-        Dim lDescriptions = Descriptions.SharedLib.GetDescriptions(Descriptions.CategorySelectors.Switchboard).ToList
+        Dim lDescriptions = Descriptions.SharedLib.GetDescriptions(Descriptions.CategorySelectors.PanelTypes).ToList
         lDescriptions.ForEach(Sub(d As Description) CbInstType.Items.Add(d.Text))
 
         CbNodeDescription.Items.Clear()
-        Dim lDesc = Descriptions.SharedLib.GetDescriptions(Descriptions.CategorySelectors.Solar).ToList
+        Dim lDesc = Descriptions.SharedLib.GetDescriptions(Descriptions.CategorySelectors.LoadDescriptions).ToList
         lDesc.ForEach(Sub(d As Description) CbNodeDescription.Items.Add(d.Text))
 
     End Sub

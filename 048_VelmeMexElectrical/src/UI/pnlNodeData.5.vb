@@ -111,7 +111,7 @@ Partial Public Class pnlNodeData
         'Add the distributed source to its new parent
         list.Add(UndoableChange.AddToList(node, DirectCast(DirectCast(cbParentPanel.SelectedItem, XComboItem).Item, DistributionNode).SubNodes))
 
-        Dim cmd As New ElementCommand(list, "", node, node, Nothing, Nothing, Nothing, False)
+        Dim cmd As New ElementCommand(list, "", node, node, Nothing, CType(Nothing, List(Of VelmeMex.Electrical.Elements.BusbarElement)), Nothing, False)
         ' ReloadPanels is needed because both the old and the new parent lose or gain a sub node.
         cmd.ReloadPanels = True
 
@@ -241,7 +241,7 @@ Partial Public Class pnlNodeData
 
 
             End If
-            If ActiveNode.Circuit IsNot Nothing Then ActiveNode.Circuit.CalculateCable()
+            If ActiveNode.ParentPanelFeedingCircuit() IsNot Nothing Then ActiveNode.ParentPanelFeedingCircuit().CalculateCable()
             Select Case True
                 Case ActiveGenerator IsNot Nothing
                     UpdateSourceDrawingAndPicture(ActiveGenerator)

@@ -160,7 +160,7 @@ Partial Public Class pnlPinakasDimensions
       ' First print only. The sheet is fitted to A4, and the legend goes 40 mm in from the right
       ' edge of an A4 portrait sheet, at Y 50.
       If ActivePinakas.Dimensions.PrintSettings.NeverSetBefore Then
-        ActivePinakas.Dimensions.PrintSettings = Drawings.Printing.Prepare.FitToA4(_pnlDistribution.VdDocument, False, DUnit.mm)
+        ActivePinakas.Dimensions.PrintSettings = Drawings.Printing.Prepare.FitToA4(_pnlDistribution.VdDocument, False, DUnit.Milimeter)
         ActivePinakas.Dimensions.PrintSettings.LegendScale = ActivePinakas.Dimensions.PrintSettings.Scale
         Dim text_width As Double = 40
         ActivePinakas.Dimensions.PrintSettings.LegendPosition = New Geometry.Point(Paper.A4Portrait.Width_mm - text_width, 50, 0, -1, -1)
@@ -170,11 +170,11 @@ Partial Public Class pnlPinakasDimensions
 
       Dim pfm As New Applications.WindowsForms.Printing.frmPrintPreview(_pnlDistribution.VdDocument,
                                                                         ActivePinakas.Dimensions.PrintSettings,
-                                                                       DUnit.mm, _Sketcher.GetLegendBlock(ActivePinakas), _Sketcher.GetFormAttributes(ActivePinakas, _pnlDistribution.Project), True, True, Nothing, pdf1, True, True, False, "", True, "OK")
+                                                                       DUnit.Milimeter, _Sketcher.GetLegendBlock(ActivePinakas), _Sketcher.GetFormAttributes(ActivePinakas, _pnlDistribution.Project), True, True, Nothing, pdf1, True, True, False, "", True, "OK")
       Dim res As Applications.WindowsForms.Printing.frmPrintPreview.Result = pfm.Showdialog()
       Select Case res
-        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.OK
-          If res = Applications.WindowsForms.Printing.frmPrintPreview.Result.OK Then
+        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.OKPrint
+          If res = Applications.WindowsForms.Printing.frmPrintPreview.Result.OKPrint Then
             ' The accepted settings are stored before the save or print dialog opens. They stay
             ' stored even if that dialog is cancelled.
             ActivePinakas.Dimensions.PrintSettings = VelmeMex.Reflection.CopyUtil.GetCopy(pfm.PrintSettings)
@@ -217,9 +217,9 @@ Partial Public Class pnlPinakasDimensions
 
           End If
         ' This panel does nothing for PrintAll; EnableDisableTools hides that tool.
-        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.PrintAll
+        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.Cancel
         ' Continue keeps the edited settings without printing or saving.
-        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.Continue
+        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.SaveSettingsDontPrint
           ActivePinakas.Dimensions.PrintSettings = VelmeMex.Reflection.CopyUtil.GetCopy(pfm.PrintSettings)
           RaiseEvent DataChanged(Nothing, Me)
 

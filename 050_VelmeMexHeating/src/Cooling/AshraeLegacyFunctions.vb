@@ -17,7 +17,7 @@ Public Class AshraeLegacyFunctions
     ''' hour is -1 when the sun is behind the glazing, otherwise 0. With a device, each hour holds
     ''' the local-shading result.
     ''' </summary>
-    Public Shared Function GetWindowExternalShadingCoefficient24Hours(ByVal month As Integer, ByVal room As Architectural.Room, ByVal window As Architectural.Elements.Surface) As Hourly24Values
+    Public Shared Function GetWindowExternalShadingCoefficient24Hours(ByVal month As Integer, ByVal room As Room, ByVal window As Architectural.Elements.Surface) As Hourly24Values
 
         Dim coefficients(23) As Double
 
@@ -131,7 +131,7 @@ Public Class AshraeLegacyFunctions
     ''' minimum SHGF, weighted by the percent shaded. Hours without SHGF data give 0.
     ''' </summary>
     Friend Shared Function FindHeatGainSolarFromSurface(ByVal month As Integer,
-                            ByVal room As Architectural.Room,
+                            ByVal room As Room,
                             ByVal window As Architectural.Elements.Surface) As Hourly24Values
 
         Dim heatGainHourly(23) As Double
@@ -252,7 +252,7 @@ Public Class AshraeLegacyFunctions
     ''' </summary>
     Friend Shared Function CalculateHeatGainFromExternalWallOrRoof(
                                   ByVal month As Integer,
-                                  ByVal room As Architectural.Room,
+                                  ByVal room As Room,
                                   ByVal wallOrRoof As Architectural.Elements.Surface) As Hourly24Values
 
 
@@ -394,7 +394,7 @@ Public Class AshraeLegacyFunctions
     ''' 1 to 3 the envelope column; other values index outside the arrays. Item throws
     ''' KeyNotFoundException for enum values not added below.
     ''' </summary>
-    Friend Shared Function RoomTransferFunctionCoefficients(ByVal room As Architectural.Room, ByVal ncomponent As Integer) As Double()
+    Friend Shared Function RoomTransferFunctionCoefficients(ByVal room As Room, ByVal ncomponent As Integer) As Double()
 
         ' coefficients from Table 1a or Appendix D of the ASHRAE handbook
         Dim aircirculationDictionary As New Dictionary(Of Global.VelmeMex.Heating.CoolingSettings.RTFAirCirculationIndex, Double())

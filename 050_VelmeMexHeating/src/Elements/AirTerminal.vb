@@ -387,10 +387,10 @@ Public MustInherit Class AirTerminal
 
     Public Property LegendTextColor As Color
         Get
-            Return _LegendTextColor.Value
+            Return _LegendTextColor.SystemColor
         End Get
         Set(value As Color)
-            _LegendTextColor.Value = value
+            _LegendTextColor.SystemColor = value
         End Set
     End Property
 

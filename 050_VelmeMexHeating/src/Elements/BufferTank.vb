@@ -65,7 +65,7 @@ Public Class BufferTank
     End Sub
 
     Public Sub New(ByVal name As String, ByVal point As VelmeMex.Geometry.Point, ByVal angle As Double, ByVal elevation As Double,
-                   ByVal model As VelmeMex.CrossDomain.Products.BufferTankModel, floor As VelmeMex.Architectural.Elements.Floor, flat As Flat, project As CentralHeating.HeatingProject)
+                   ByVal model As VelmeMex.CrossDomain.Products.BufferTankModel, floor As VelmeMex.Architectural.Elements.Floor, flat As Flat, project As HeatingProject)
         MyBase.New()
         Me._Elevation.Value = elevation
         Me._Floor.Obj = floor
@@ -98,11 +98,11 @@ Public Class BufferTank
     ''' The project is held as Object and cast on read. Building, UnitDim and the port colours all
     ''' need it set.
     ''' </summary>
-    Public Property Project As CentralHeating.HeatingProject
+    Public Property Project As HeatingProject
         Get
-            Return CType(Me._Project, CentralHeating.HeatingProject)
+            Return CType(Me._Project, HeatingProject)
         End Get
-        Set(value As CentralHeating.HeatingProject)
+        Set(value As HeatingProject)
             Me._Project = value
         End Set
     End Property

@@ -3024,7 +3024,7 @@ Namespace Elements
                 Dim j2 As Integer = i_found + 1 : If j2 > Polyline.Vertexes.Count - 1 Then j2 -= Polyline.Vertexes.Count
                 Dim j3 As Integer = i_found + 2 : If j3 > Polyline.Vertexes.Count - 1 Then j3 -= Polyline.Vertexes.Count
                 Dim Ip As Point = Nothing
-                If Line.Intersects(Polyline.Vertexes(j1), Polyline.Vertexes(i_found), Polyline.Vertexes(j2), Polyline.Vertexes(j3), Ip, True, Line.IntersectionType.Segment_Segment_LineIntersect) Then
+                If Line.Intersects(Polyline.Vertexes(j1), Polyline.Vertexes(i_found), Polyline.Vertexes(j2), Polyline.Vertexes(j3), Ip, True, Line.IntersectionType.Segment_Segment_Sub_LineIntersect) Then
                     Dim myPLine As New List(Of Vertex)
                     For i As Integer = 0 To Polyline.Vertexes.Count - 1
                         Select Case i
@@ -3274,7 +3274,7 @@ Namespace Elements
 
                         ' Try to find Intersection of line that partitioned outside two Vertices and the Polyline..
                         Dim IP As Point = Nothing   ' Intersection point of the line and the polyline
-                        If Line.Intersects(Polyline.Vertexes(iStart), Polyline.Vertexes(iCurrentVertexTemp), Polyline.Vertexes(iEnd), Polyline.Vertexes(iNextVertexTemp), IP, True, Line.IntersectionType.Segment_Segment_LineIntersect) Then
+                        If Line.Intersects(Polyline.Vertexes(iStart), Polyline.Vertexes(iCurrentVertexTemp), Polyline.Vertexes(iEnd), Polyline.Vertexes(iNextVertexTemp), IP, True, Line.IntersectionType.Segment_Segment_Sub_LineIntersect) Then
                             For k As Integer = 0 To Polyline.Vertexes.Count - 1
                                 Select Case k
                                     Case iEnd 'Second Vertex
@@ -3469,22 +3469,22 @@ Namespace Elements
             ' The first try places p3 on the perpendicular to p1–p2 at p2, on either side. If that
             ' fails, p2 is placed on the perpendicular to p4–p3 at p3. The first success ends the
             ' procedure.
-            If Line.Intersects(p2, p5, p3, p4, IP, True, Line.IntersectionType.Line_Line_LineIntersect) Then
+            If Line.Intersects(p2, p5, p3, p4, IP, True, Line.IntersectionType.LinexLine) Then
                 p3 = IP : Exit Sub
             Else
                 p5 = p2.Polar(p1.GetAngle(p2) + Math.PI / 2.0, 10000)
                 IP = Nothing
-                If Line.Intersects(p2, p5, p3, p4, IP, True, Line.IntersectionType.Line_Line_LineIntersect) Then
+                If Line.Intersects(p2, p5, p3, p4, IP, True, Line.IntersectionType.LinexLine) Then
                     p3 = IP : Exit Sub
                 Else
                     p5 = p3.Polar(p4.GetAngle(p3) - Math.PI / 2.0, 10000)
                     IP = Nothing
-                    If Line.Intersects(p3, p5, p1, p2, IP, True, Line.IntersectionType.Line_Line_LineIntersect) Then
+                    If Line.Intersects(p3, p5, p1, p2, IP, True, Line.IntersectionType.LinexLine) Then
                         p2 = IP : Exit Sub
                     Else
                         p5 = p3.Polar(p4.GetAngle(p3) + Math.PI / 2.0, 10000)
                         IP = Nothing
-                        If Line.Intersects(p3, p5, p1, p2, IP, True, Line.IntersectionType.Line_Line_LineIntersect) Then
+                        If Line.Intersects(p3, p5, p1, p2, IP, True, Line.IntersectionType.LinexLine) Then
                             p2 = IP : Exit Sub
                         End If
                     End If
@@ -3535,7 +3535,7 @@ Namespace Elements
                 ' Edges are tried in vertex order, with the closing edge last, so the two points
                 ' are the first two crossings by edge index, not by position along the line. i3
                 ' and i4 are those edge indexes. p3 may already be set when False is returned.
-                If Line.Intersects(lP1, lP2, p1, p2, IP, True, Line.IntersectionType.Segment_Line_LineIntersect) Then
+                If Line.Intersects(lP1, lP2, p1, p2, IP, True, Line.IntersectionType.ExtendArg) Then
                     If p3 Is Nothing Then
                         p3 = IP : i3 = i
                     Else

@@ -1173,7 +1173,7 @@ Namespace Libraries
                 ' caps it at 0.45, the last grid row, instead of using VA_m and its 0.375 cap.
                 Dim x2 = Units.ConvertToBaseUnit(VA, _VA.ViewUnit)
                 If x2 > 0.45 Then x2 = 0.45
-                Return TableInterpolation(Table, x1, x2)
+                Return Math.Util.TableInterpolation(Table, x1, x2)
             End Get
         End Property
         Private _D_THITA_HSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "ΔθΗ", "N1", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", CType(20, SchemaInfo.PropType), False, "")
@@ -1344,7 +1344,7 @@ Namespace Libraries
                 Table(0, 8) = 0.3 : Table(1, 8) = 0.253 : Table(2, 8) = 0.253 : Table(3, 8) = 0.245 : Table(4, 8) = 0.225 : Table(5, 8) = 0.2
                 Table(0, 9) = 0.3375 : Table(1, 9) = 0.321 : Table(2, 9) = 0.321 : Table(3, 9) = 0.31 : Table(4, 9) = 0.293 : Table(5, 9) = 0.265
                 Table(0, 10) = 0.375 : Table(1, 10) = 0.421 : Table(2, 10) = 0.421 : Table(3, 10) = 0.405 : Table(4, 10) = 0.385 : Table(5, 10) = 0.354
-                Return TableInterpolation(Table, Su_m / Lamda_E_W, (VA_m))
+                Return Math.Util.TableInterpolation(Table, Su_m / Lamda_E_W, (VA_m))
             End Get
         End Property
         Private _BgSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "Qot", "N0", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "Cat_HeatOutput", CType(20, SchemaInfo.PropType), False, "")
@@ -1366,7 +1366,7 @@ Namespace Libraries
                 Table(0, 6) = 0.225 : Table(1, 6) = 42.5 : Table(2, 6) = 49.5 : Table(3, 6) = 56.5 : Table(4, 6) = 62 : Table(5, 6) = 67.1
                 Table(0, 7) = 0.3 : Table(1, 7) = 26.8 : Table(2, 7) = 31.6 : Table(3, 7) = 36.4 : Table(4, 7) = 41.5 : Table(5, 7) = 46
                 Table(0, 8) = 0.375 : Table(1, 8) = 13.4 : Table(2, 8) = 15.5 : Table(3, 8) = 18.2 : Table(4, 8) = 21.1 : Table(5, 8) = 24.1
-                Return TableInterpolation(Table, Su_m / Lamda_E_W, (VA_m))
+                Return Math.Util.TableInterpolation(Table, Su_m / Lamda_E_W, (VA_m))
             End Get
         End Property
         Private _a_DSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "aD", "N2", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", CType(20, SchemaInfo.PropType), False, "")
@@ -1386,7 +1386,7 @@ Namespace Libraries
                 Table(0, 7) = 0.3 : Table(1, 7) = 1.053 : Table(2, 7) = 1.049 : Table(3, 7) = 1.044 : Table(4, 7) = 1.039
                 Table(0, 8) = 0.375 : Table(1, 8) = 1.056 : Table(2, 8) = 1.051 : Table(3, 8) = 1.046 : Table(4, 8) = 1.042
 
-                Return TableInterpolation(Table, Rb_W, (VA_m))
+                Return Math.Util.TableInterpolation(Table, Rb_W, (VA_m))
             End Get
         End Property
         Private _m_DSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "mD", "N2", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", CType(20, SchemaInfo.PropType), False, "")
@@ -1418,7 +1418,7 @@ Namespace Libraries
                 Table(0, 6) = 0.225 : Table(1, 6) = 1.048 : Table(2, 6) = 1.038 : Table(3, 6) = 1.0295 : Table(4, 6) = 1.026
                 Table(0, 7) = 0.3 : Table(1, 7) = 1.0395 : Table(2, 7) = 1.031 : Table(3, 7) = 1.024 : Table(4, 7) = 1.021
                 Table(0, 8) = 0.375 : Table(1, 8) = 1.03 : Table(2, 8) = 1.024 : Table(3, 8) = 1.018 : Table(4, 8) = 1.016
-                Return TableInterpolation(Table, Rb_W, (VA_m))
+                Return Math.Util.TableInterpolation(Table, Rb_W, (VA_m))
             End Get
         End Property
         Private _m_uSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "mu", "N3", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", CType(20, SchemaInfo.PropType), False, "")

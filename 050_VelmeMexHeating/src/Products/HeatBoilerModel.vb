@@ -411,14 +411,14 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
 
         ' With angle 0 and the default size, v0 lands at (-0.3, +0.4) from p0, one corner of a 0.6
         ' × 0.8 rectangle.
-        Dim v0 As Point = p0.Polar(angle + PiDiv2, Depth / 2000)
+        Dim v0 As Point = p0.Polar(angle + HALF_PI, Depth / 2000)
         v0 = v0.Polar(angle + Pi, Length / 2000)
 
         Dim v1 As Point = v0.Polar(angle, Length / 1000)
         ' Stopping 0.02 short of the far side leaves room for the chamfer. With the defaults, v2 =
         ' (0.3, -0.38) and v3 = (0.28, -0.4).
-        Dim v2 As Point = v1.Polar(angle - PiDiv2, Depth / 1000 - ChamferSize)
-        Dim v3 As Point = v1.Polar(angle - PiDiv2, Depth / 1000)
+        Dim v2 As Point = v1.Polar(angle - HALF_PI, Depth / 1000 - ChamferSize)
+        Dim v3 As Point = v1.Polar(angle - HALF_PI, Depth / 1000)
         v3 = v3.Polar(angle + Pi, ChamferSize)
         ' The side between the chamfers is shortened by two chamfer sizes, e.g. 0.6 - 0.04 = 0.56,
         ' which brings v4 to (-0.28, -0.4).
@@ -435,7 +435,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
         For Each v As Point In New List(Of Point) From {v2, v3, v4, v5}
             ' Each point is pushed 1 mm outward, past the chamfered side, so it does not coincide
             ' with the footprint.
-            Dim p1 As Point = v.Polar(angle - PiDiv2, 0.001)
+            Dim p1 As Point = v.Polar(angle - HALF_PI, 0.001)
             Dim p2 As Point = p1
             p2.Z += (Height / 1000 - 0.2)
             ControlBaseFace.Vertexes.Add(New Vertex(p1))

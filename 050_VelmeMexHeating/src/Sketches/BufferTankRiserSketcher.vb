@@ -31,11 +31,11 @@ Namespace Sketches
         ''' tank.
         ''' </summary>
         Private _isTriodeValve As Boolean = True
-        Public Property PrimarySupplyPoint As gPoint = New gPoint(0, 0)
-        Public Property PrimaryReturnPoint As gPoint = New gPoint(0, 0)
+        Public Property PrimarySupplyPoint As gPoint = New gPoint(0, 0) Implements VelmeMex.Piping.Sketches.IRiserSketch.PrimarySupplyPoint
+        Public Property PrimaryReturnPoint As gPoint = New gPoint(0, 0) Implements VelmeMex.Piping.Sketches.IRiserSketch.PrimaryReturnPoint
         Public Property PrimaryLeftReturnPoint As gPoint = New gPoint(0, 0)
         Public Property PrimaryLeftSupplyPoint As gPoint = New gPoint(0, 0)
-        Public Property PrimarySolarReturnPoint As gPoint = New gPoint(0, 0)
+        Public Property PrimarySolarReturnPoint As gPoint = New gPoint(0, 0) Implements VelmeMex.Piping.Sketches.IRiserSketch.PrimarySolarReturnPoint
 
         Public Sub New(Document As Document, riserSettings As RiserSettings, btank As Elements.BufferTank, isTriodeValve As Boolean)
             Me.Document = document
@@ -70,7 +70,7 @@ Namespace Sketches
             Dim Figures = New List(Of vdFigure)
 
             Dim BLKName As String = BlockFullPath(_bTank.GetRiserBlockDWG(_isTriodeValve))
-            Dim block = Document.LoadBlock(BLKName)
+            Dim block = Document.LoadBlock(BLKName, "")
             Dim ins = Document.CreateVDInsert(False, block, New gPoint(0, 0), "0", 0, 1, 1, 1, TSystem.Collections.Utils.ArrayToDictionary(Of String)(_bTank.RiserAttributes))
             Figures.Add(ins)
 

@@ -191,8 +191,8 @@ Namespace Tools
           ' Editing is refused while either the supply or the return pipe is attached. The command
           ' then returns before any change is built.
           If circuit.SupplyPipe IsNot Nothing OrElse circuit.ReturnPipe IsNot Nothing Then
-            Dim txt As String = SimpleLocalization.L("UFH circuit is connected, cannot edit", "Το UFH κυκλωμα είναι συνδεδεμένο, δεν μπορείτε να το διορθώσετε")
-            Dim cat As String = SimpleLocalization.L("Edit UFH circuit", "Διόρθωση UFH κυκλώματος")
+            Dim txt As String = Applications.SimpleLocalization.L("UFH circuit is connected, cannot edit", "Το UFH κυκλωμα είναι συνδεδεμένο, δεν μπορείτε να το διορθώσετε")
+            Dim cat As String = Applications.SimpleLocalization.L("Edit UFH circuit", "Διόρθωση UFH κυκλώματος")
             MsgBox(txt, MsgBoxStyle.Exclamation, cat)
             Return Nothing
           End If
@@ -210,8 +210,8 @@ Namespace Tools
         Case "ufhnextvertex"
           Dim circuit As Heating.Elements.UnderfloorCircuit = _project.Building.ActiveFloor.Selection(0)
           If circuit.SupplyPipe IsNot Nothing OrElse circuit.ReturnPipe IsNot Nothing Then
-            Dim txt As String = SimpleLocalization.L("UFH circuit is connected, cannot edit", "Το UFH κυκλωμα είναι συνδεδεμένο, δεν μπορείτε να το διορθώσετε")
-            Dim cat As String = SimpleLocalization.L("Edit UFH circuit", "Διόρθωση UFH κυκλώματος")
+            Dim txt As String = Applications.SimpleLocalization.L("UFH circuit is connected, cannot edit", "Το UFH κυκλωμα είναι συνδεδεμένο, δεν μπορείτε να το διορθώσετε")
+            Dim cat As String = Applications.SimpleLocalization.L("Edit UFH circuit", "Διόρθωση UFH κυκλώματος")
             MsgBox(txt, MsgBoxStyle.Exclamation, cat)
             Return Nothing
           End If

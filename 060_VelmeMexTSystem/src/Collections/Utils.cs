@@ -88,5 +88,20 @@ namespace VelmeMex.TSystem.Collections
       var other = second.ToList();
       return first.Distinct().Where(other.Contains).ToList();
     }
+
+    /// <summary>
+    /// A two-row table (as Drawings.General.Att builds it: keys in row 0, values in row 1) as a
+    /// dictionary, column by column; a later repeat of a key wins. Null or an empty table gives an
+    /// empty dictionary.
+    /// </summary>
+    public static Dictionary<T, T> ArrayToDictionary<T>(T[,] array)
+    {
+      var result = new Dictionary<T, T>();
+      if (array == null || array.GetLength(0) < 2) return result;
+      for (int column = 0; column < array.GetLength(1); column++)
+        if (array[0, column] != null)
+          result[array[0, column]] = array[1, column];
+      return result;
+    }
   }
 }

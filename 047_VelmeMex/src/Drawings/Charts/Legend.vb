@@ -154,6 +154,8 @@ Namespace Drawings.Charts
                     ' Example: chart 200 x 150, legend 60 x 40, margin 7 places the legend at
                     ' (133, 14).
                     LegendLocation = New Point(ChartWidth - LegendBox.Width - _Margin, _Margin * 2)
+                Case Placements.InsideTopLeft
+                    LegendLocation = New Point(_Margin, ChartHeight - LegendBox.Height - _Margin)
                 Case Placements.InsideTopRight
                     LegendLocation = New Point(ChartWidth - LegendBox.Width - _Margin, ChartHeight - LegendBox.Height - _Margin)
                 Case Placements.OutsideTop_RightAlignment
@@ -174,6 +176,8 @@ Namespace Drawings.Charts
             InsideBottomRight = 2
             OutsideTop_RightAlignment = 3
             OutsideRight_TopAlignment = 4
+            ''' <summary>Inside the axes, in their top-left corner.</summary>
+            InsideTopLeft = 5
             AutoSelect = 10
         End Enum
         Public Property Placement As Legend.Placements

@@ -83,7 +83,7 @@ Public Class pnlHandoverReport
         Dim commands As New Dictionary(Of String, Action)
         commands.Add("gridexporttoexcel", Sub() VelmeMex.WindowsForms.Infragistics.Grids.ExportDBGridToExcel(HandoverReportGrid, ""))
         commands.Add("gridautosizecolumns", Sub() HandoverReportGrid.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.None, Infragistics.Win.UltraWinGrid.AutoResizeColumnWidthOptions.All))
-        commands.Add("printhandoverreport60364", Sub() PrintHandover60364(ReportDestination.Preview))
+        commands.Add("printhandoverreport60364", Sub() PrintHandover60364(ReportDestination.Screen))
         ' Keys are matched in lower case, so callers may use any casing. An unknown command does
         ' nothing, and the result is False for every command, handled or not.
         If commands.ContainsKey(cmd.ToLowerInvariant) Then commands(cmd.ToLowerInvariant).Invoke

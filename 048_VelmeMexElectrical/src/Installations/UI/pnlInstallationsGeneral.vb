@@ -161,7 +161,7 @@ Public Class pnlInstallationsGeneral
     End Property
 
     Private Sub InitializeSubPanels()
-        _pnlEditPrintSettings = New pnlEditSettings(_Project.ReportSettings, pnlEditSettings.Modes.ReportWithLayers, True)
+        _pnlEditPrintSettings = New pnlEditSettings(_Project.ReportSettings, pnlEditSettings.Modes.ProjectSettings, True)
         _pnlElectrician = New pnlInstallationsElectrician(_Project)
         _pnlYDE = New pnlInstallationsYDE(_Project)
         _pnlConsumer = New pnlInstallationsConsumer(_Project)

@@ -434,7 +434,7 @@ Partial Public Class pnlProjectOutputYDE
         End If
 
         If DrawingsSelected AndAlso CType(FormsApplication.Current, VelmeMex.Applications.Application).Settings.MessageSettings.Show_RTFDoesNotSupportGraphicsMessage Then
-            Dim msg = New frmDialogWithCheck(Strings("CaptionProjectOutput"), Strings("RTFDoesNotSupportGraphics"), frmDialogWithCheck.Icons.Information)
+            Dim msg = New frmDialogWithCheck(Strings("CaptionProjectOutput"), Strings("RTFDoesNotSupportGraphics"), frmDialogWithCheck.Icons.Info)
             msg.ShowDialog()
             ' The "don't show again" choice is saved at once.
             CType(FormsApplication.Current, VelmeMex.Applications.Application).Settings.MessageSettings.Show_RTFDoesNotSupportGraphicsMessage = Not CBool(msg.DontShowAgainChecked)
@@ -639,7 +639,7 @@ Partial Public Class pnlProjectOutputYDE
 
         ' 6. Read result and update settings
         Dim res As frmPrintPreview.Result = frmPrev.Showdialog()
-        If (res = frmPrintPreview.Result.Save) Or (res = frmPrintPreview.Result.Print) Then
+        If (res = frmPrintPreview.Result.SaveSettingsDontPrint) Or (res = frmPrintPreview.Result.OKPrint) Then
             Floor.PrintSettings = CopyUtil.GetCopy(Of VelmeMex.Drawings.Printing.Settings)(frmPrev.PrintSettings)
             RaiseEvent DataChanged(Nothing, Me) ' την άδεια από το άκυρο cmd, για να μην πιαστεί το project ως dirty. Έχει συμπεριληφθεί το SetHistorycheckpoint εντός του showdialog
         End If
@@ -648,7 +648,7 @@ Partial Public Class pnlProjectOutputYDE
     Private Sub EnsurePrintSettingsHaveBeenSet(floor As Architectural.Elements.Floor, floorSketch As Architectural.Sketches.FloorSketch)
         ' Only on first use: fits the sketch to A4 in metres.
         If floor.PrintSettings.NeverSetBefore Then
-            Dim settings As VelmeMex.Drawings.Printing.Settings = VelmeMex.Drawings.Printing.Prepare.FitToA4(floorSketch.Document, True, VelmeMex.Drawings.Printing.DUnit.m)
+            Dim settings As VelmeMex.Drawings.Printing.Settings = VelmeMex.Drawings.Printing.Prepare.FitToA4(floorSketch.Document, True, VelmeMex.Drawings.Printing.DUnit.Meter)
             floor.PrintSettings = settings
             floor.PrintSettings.LegendVisible = Not floor.LegendVisible
         End If
@@ -678,7 +678,7 @@ Partial Public Class pnlProjectOutputYDE
     Private Function GetPrintPreviewForm(legendBlock As vdBlock, floor As Architectural.Elements.Floor, floorSketch As Architectural.Sketches.FloorSketch) As frmPrintPreview
         Dim attr As Dictionary(Of String, String) = Tools.ElectricalTools.FormAttributeValues(_Project, floor, True)
 
-        Dim form As New frmPrintPreview(floorSketch.Document, floor.PrintSettings, VelmeMex.Drawings.Printing.DUnit.m, legendBlock, attr, True, True, Nothing, False,
+        Dim form As New frmPrintPreview(floorSketch.Document, floor.PrintSettings, VelmeMex.Drawings.Printing.DUnit.Meter, legendBlock, attr, True, True, Nothing, False,
                                         True, True, True, "", True, "OK")
         Return form
     End Function

@@ -215,7 +215,7 @@ Public Class frmLibImportExportFeeders
     Private Sub MyTree_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles MyTree.NodeMouseClick
         ' A right-click does not select the node by itself, so it is selected here.
         If e.Button = MouseButtons.Right Then
-            DirectCast(sender, TreeView).SelectedNode = e.Node()
+            DirectCast(sender, System.Windows.Forms.TreeView).SelectedNode = e.Node()
         End If
     End Sub
 

@@ -357,7 +357,7 @@ Partial Public Class pnlLibElectricians
         File = "C:\VelmeMex\PanelCADInst\Database\PanelUserLibraries.MDB"
         If System.IO.File.Exists(File) Then
             Dim DS As DataSet = Nothing
-            If IO.File.Exists(File) Then
+            If System.IO.File.Exists(File) Then
                 ' Any failure to read the old database counts as "no old electricians".
                 Try
                     DS = MDBDataAccess.GetDatasetFromMDB(File)
@@ -380,7 +380,7 @@ Partial Public Class pnlLibElectricians
     ''' </summary>
     Private Function ImportOldLibrary(Optional File As String = "") As Boolean
         If File = "" Then File = Dialogs.SelectMDBFile()
-        If IO.File.Exists(File) Then
+        If System.IO.File.Exists(File) Then
             Dim DS As DataSet = Nothing
             Try
                 DS = MDBDataAccess.GetDatasetFromMDB(File)
@@ -573,7 +573,7 @@ Partial Public Class pnlLibElectricians
         Dim File As String = Dialogs.SelectFile(_Strings("Message_Photo"), VelmeMex.Applications.Application.Current.Folders.MyDocumentsFolder, "Images|*.bmp;*.png;*.gif;*.jpg;*.jpeg", "")
         ' A cancelled dialog gives a path that does not exist, so nothing changes. Only the file
         ' path is stored; the image file itself is not copied.
-        If IO.File.Exists(File) Then
+        If System.IO.File.Exists(File) Then
             Select Case True
                 Case sender Is btnBrowse1 : textImage1.Text = File
                 Case sender Is btnBrowse2 : textImage2.Text = File

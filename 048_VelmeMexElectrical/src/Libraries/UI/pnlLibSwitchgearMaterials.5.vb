@@ -295,7 +295,7 @@ Partial Public Class pnlLibSwitchgearMaterials
         ' The tree node's children are reloaded only for a command holding exactly one
         ' Modification. Adds, removals and multi-change commands leave the tree as it is. A tree
         ' node must be selected when this runs.
-        If cmd.Changes.Count = 1 AndAlso cmd.Changes(0).ChangeType = UndoableChange.ChangeTypes.Modification Then
+        If cmd.Changes.Count = 1 AndAlso cmd.Changes(0).ChangeType = UndoableChange.ChangeTypes.ChangePropertyValue Then
             ' Task 7255
             MyTree.SelectedNode.Nodes.Clear()
             LoadMyTree(MyTree.SelectedNode)

@@ -91,8 +91,8 @@ Public Class pnlLibYDKEMaterials_OLD
         _Controls.Localize(Application.Current.Language)
         WindowsForms.Fonts.SetFont(Me, True)
 
-        Dim GridMode As WindowsForms.Infragistics.Grids.GridMode = WindowsForms.Infragistics.Grids.GridMode.DisplayForEdit
-        If OnlyForSelection Then GridMode = WindowsForms.Infragistics.Grids.GridMode.SelectMultiRows
+        Dim GridMode As WindowsForms.Infragistics.Grids.GridMode = WindowsForms.Infragistics.Grids.GridMode.EditOnly
+        If OnlyForSelection Then GridMode = WindowsForms.Infragistics.Grids.GridMode.Selecter
         _xMaterials = New XGrid(Me.GridMaterials, GridMode, Application.Current.Language, _Controls.Translations, "ElectricalInstallations\" & Me.Name, {"Name"}, 1)
         _xMaterials.SetInitiateGridMethod(AddressOf InitiateGrid)
 

@@ -72,16 +72,16 @@ Public Class PeopleHeatGainsAndCoolingLoads
         Me.InitializeHeaderFooter()
         'TITLE
         Me.Content.Add(Template.ReportSectionTitle(_doc, MyBase.PageNetWidth, MyBase.Title, "", ""))
-        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Document.DefaultTextAlignment))
+        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))
 
         Me.Content.Add(Me.GetHeaderTable())
-        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmallLabel"), Document.DefaultTextAlignment))
+        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmallLabel"), Style.HorizontalAlignments.Default))
 
         Me.Content.Add(Me.GetRoomPeopleDataTable())
-        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Document.DefaultTextAlignment))
+        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))
 
         Me.Content.Add(Me.GetRoomTransferFunctionTable())
-        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Document.DefaultTextAlignment))
+        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))
 
         Me.Content.Add(Me.GetHeatGainsBodyTable())
 
@@ -89,7 +89,7 @@ Public Class PeopleHeatGainsAndCoolingLoads
         Me.Content.Add(New PageBreak())
 
         Me.Content.Add(Me.GetFormulaTable())
-        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Document.DefaultTextAlignment))
+        Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))
 
         Me.Content.Add(Me.GetChartTable())
 

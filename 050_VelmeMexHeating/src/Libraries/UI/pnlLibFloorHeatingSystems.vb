@@ -46,7 +46,7 @@ Public Class pnlLibFloorHeatingSystems
     Private WithEvents _XGridCovers As WindowsForms.XGrid
     Private _XGridSystems As WindowsForms.XGrid
 
-    Private _frmSelect As Products.UI.frmSelectLibProducts
+    Private _frmSelect As VelmeMex.Products.UI.frmSelectLibProducts
     Private _HelpTopic As String
     Private _clipSer As New ClipboardSerializer(Nothing)
 
@@ -681,7 +681,7 @@ Public Class pnlLibFloorHeatingSystems
     ''' </summary>
     Private Sub btnSelectTube_Click(sender As System.Object, e As System.EventArgs) Handles btnSelectTube.Click
         If _frmSelect Is Nothing Then
-            _frmSelect = New Products.UI.frmSelectLibProducts(_Units, Products.UI.frmSelectLibProducts.Modes.DBAdmin, Applications.Application.Current.Language, Categories.HeatingPipes)
+            _frmSelect = New VelmeMex.Products.UI.frmSelectLibProducts(_Units, VelmeMex.Products.UI.frmSelectLibProducts.Modes.SelectModel, Applications.Application.Current.Language, Categories.HeatingPipes)
         End If
         If _frmSelect.ShowDialog(Nothing, Nothing) = DialogResult.OK Then
             If _frmSelect.SelectedModel IsNot Nothing Then

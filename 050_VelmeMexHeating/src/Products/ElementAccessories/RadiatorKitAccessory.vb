@@ -117,7 +117,7 @@ Public Class RadiatorKitAccessory
             End If
 
             _transformationMatrix.TranslateMatrix(-1 * InletPortOfRadiator.Point.TogPoint)
-            _transformationMatrix.RotateAboutAxis(InletPortOfRadiator.DirectionVector.ToVdVector, Angle.DToR(rotationAngle))
+            _transformationMatrix.RotateAboutAxis(InletPortOfRadiator.DirectionVector.ToVdVector, Geometry.Angle.DToR(rotationAngle))
             _transformationMatrix.TranslateMatrix(InletPortOfRadiator.Point.TogPoint)
         End If
     End Sub

@@ -742,7 +742,7 @@ Partial Public Class pnlAirDiffuserModelSpecific
             RaiseEvent DataChanged(cmd, Me)
 
             ' After a spigot is added, the 3D view is redrawn with the current render mode.
-            Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
+            Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, False, _RenderMode)
         End If
 
 
@@ -932,9 +932,9 @@ Partial Public Class pnlAirDiffuserModelSpecific
             Dim button As ToolStripButton = sender
             Dim doc As vdDocument = button.Tag
             Select Case button.Name.ToLowerInvariant
-                Case "wireframe" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Wire2d : _RenderMode = Drawings.ViewTypes3D.Wireframe : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
-                Case "hide" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Hide : _RenderMode = Drawings.ViewTypes3D.Hide : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
-                Case "render" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Render : _RenderMode = Drawings.ViewTypes3D.Render : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, , _RenderMode)
+                Case "wireframe" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Wire2d : _RenderMode = Drawings.ViewTypes3D.Wireframe : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, False, _RenderMode)
+                Case "hide" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Hide : _RenderMode = Drawings.ViewTypes3D.Hide : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, False, _RenderMode)
+                Case "render" : VD3DModel.ActiveDocument.RenderMode = vdRender.Mode.Render : _RenderMode = Drawings.ViewTypes3D.Render : Heating.Sketches.Util.Update3DDrawing(_currentModel, VD3DModel, False, _RenderMode)
                 Case Else : VelmeMex.Applications.WindowsForms.ToolsHandler.VDrawToolAction(button.Name, doc)
             End Select
         End If

@@ -54,7 +54,7 @@ Public Class pnlRadiatorModels
         SetIcons()
         _xControls = New XControlList(Me, VelmeMex.Products.Resources.GetResourceManager("pnlLibProducts"))
         _xControls.Localize(_Language)
-        _xModels = New XGrid(GridModels, , _Language, _xControls.ResourceManager)
+        _xModels = New XGrid(GridModels, Grids.GridMode.FullControl, _Language, _xControls.ResourceManager)
         _xModels.SetInitiateGridMethod(AddressOf InitiateDBGridModels)
         Localize(_Language)
     End Sub
@@ -134,7 +134,7 @@ Public Class pnlRadiatorModels
     Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action, IModelMainPanel.Action
         Select Case cmd.ToLowerInvariant
             Case "gridexporttoexcel", "exportexcel"
-                ExportDBGridToExcel(GridModels)
+                Grids.ExportDBGridToExcel(GridModels)
             Case "gridautosizecolumns", "columnautofit"
                 GridModels.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.None, True)
             Case "cut", cmnuCutModels.Name.ToLowerInvariant
@@ -275,10 +275,10 @@ Public Class pnlRadiatorModels
         ' hidden only in read-only mode.
         _xModels.HiddenColumnsIfAllRowsEmpty.Clear()
         If pnlProducts.Locked Then
-            _xModels.Mode = GridMode.ReadOnly
+            _xModels.Mode = Grids.GridMode.ReadOnly
             _xModels.HiddenColumnsIfAllRowsEmpty.AddRange(pnlProducts.CurrentTable.ModelHiddenColumnsIfRowsAreZero)
         Else
-            _xModels.Mode = GridMode.Edit_AddNew
+            _xModels.Mode = Grids.GridMode.EditAndAddRows
         End If
         _xModels.AllowRowReorder = True
         _xModels.Datasource = Manager.Instance.GetModelsDatasource(pnlProducts.CurrentTable)
@@ -287,9 +287,9 @@ Public Class pnlRadiatorModels
 
 
         ' Groups are rebuilt from the current table on every update.
-        ClearGroups(GridModels.DisplayLayout)
+        Grids.ClearGroups(GridModels.DisplayLayout)
         For Each group As Triple(Of String, String(), Color) In pnlProducts.CurrentTable.ModelGroupProperties
-            AddGroup(GridModels.DisplayLayout, group.A, _Strings(group.A), group.B, group.C)
+            Grids.AddGroup(GridModels.DisplayLayout, group.A, _Strings(group.A), group.B, group.C)
         Next
         ' A category of "-" is left out of the caption.
         If pnlProducts.CurrentTable.CategoryName = "-" Then
@@ -739,9 +739,9 @@ Public Class pnlRadiatorModels
     ''' </summary>
     Private Sub DBGrid2Aux_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs)
         Dim cols() As String = {"Turns", "KV"}
-        Dim coll As List(Of Grids.Column) = GetColumns(DBGrid2Aux.Name, cols)
+        Dim coll As List(Of Grids.Column) = Grids.GetColumns(DBGrid2Aux.Name, cols)
         e.Layout.Bands(0).ColHeadersVisible = False
-        InitiateDisplayedColumns(DBGrid2Aux.DisplayLayout, GridMode.ReadOnly, coll)
+        Grids.InitiateDisplayedColumns(DBGrid2Aux.DisplayLayout, Grids.GridMode.ReadOnly, coll)
         e.Layout.Bands(0).Columns("Turns").Header.Caption = _Strings("Turns")
         e.Layout.Bands(0).Columns("KV").Header.Caption = _Strings("KV")
         e.Layout.Override.BorderStyleRow = Infragistics.Win.UIElementBorderStyle.None

@@ -59,9 +59,9 @@ Namespace Global.VelmeMex.Drawings.Charts
                 Select Case _FillPattern
                     Case Element.FillPatterns.Solid
                         Pline.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid)
-                    Case Element.FillPatterns.Dotted
+                    Case Element.FillPatterns.Dot
                         Pline.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(CType(9, VectorDraw.Professional.Constants.VdConstFill))
-                    Case Element.FillPatterns.Hatched
+                    Case Element.FillPatterns.Crosslined
                         Pline.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(VectorDraw.Professional.Constants.VdConstFill.VdFillModeHatchDiagCross)
                     Case Else
                         Pline.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid)

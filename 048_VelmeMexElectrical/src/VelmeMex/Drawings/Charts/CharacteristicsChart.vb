@@ -51,7 +51,7 @@ Namespace Global.VelmeMex.Drawings.Charts
                               sYDesc, nYMin, nYMax, 10, "N1",
                               Nothing, 0, 2.5, 3, 3, True)
 
-            _Legend = New Legend(Me, 2.5, 1, True, Legend.Placements.LeftTop)
+            _Legend = New Legend(Me, 2.5, 1, True, Legend.Placements.InsideTopLeft)
 
             _vd = vd
             _Behaviour = Behaviour
@@ -117,7 +117,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             If lAddPPCFuseCurve And PPCFuseIn > 0 Then
                 Dim CG As Electrical.Libraries.CharacteristicsGroup = Electrical.Libraries.Characteristics.SharedLib.GetGroup(New Guid("f91cfb3a-7aea-4b74-836c-9f1fcb80ba26"))
                 Dim CD As Electrical.Libraries.CharacteristicDevice = CG.GetDevice(PPCFuseIn)
-                Dim Curve As CharacteristicCurve = New CharacteristicCurve(CD, Me, Electrical.Libraries.CharacteristicDevice.CurvesTypes.Tripping, 0.3, Black, LineTypes.DASHDOT, 0, 50)
+                Dim Curve As CharacteristicCurve = New CharacteristicCurve(CD, Me, Electrical.Libraries.CharacteristicDevice.CurvesTypes.Tripping, 0.3, System.Drawing.Color.Black, LineTypes.DASHDOT, 0, 50)
                 Curve.ShowAdditionalTag = True
                 _Elements.Add(Curve)
             End If
@@ -137,7 +137,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             Me.Legend.Placement = LegendPlacement
             ' On Auto, the placement is computed from the drawn curves. GetLegendPlacement returns
             ' Auto to mean top-right.
-            If Me.Legend.Placement = Geometry.Rectangle.Placements.Auto Then
+            If Me.Legend.Placement = Legend.Placements.AutoSelect Then
                 Me.Legend.Placement = GetLegendPlacement(Document.vdDoc)
             End If
             Me.Legend.Draw(Document)
@@ -170,7 +170,7 @@ Namespace Global.VelmeMex.Drawings.Charts
         ''' </summary>
         Private Function GetLegendPlacement(Document As VectorDraw.Professional.vdObjects.vdDocument) As Legend.Placements
 
-            If _Elements.Count = 0 Then Return Geometry.Rectangle.Placements.LeftTop
+            If _Elements.Count = 0 Then Return Legend.Placements.InsideTopLeft
 
             Dim LegendWidth As Double = Me.Legend.PrecalculatedWidth(Document)
             Dim LegendHeight As Double = Me.Legend.PrecalculatedHeight
@@ -192,17 +192,17 @@ Namespace Global.VelmeMex.Drawings.Charts
             Dim b As Boolean = TopRight.ToPolyline.IntersectsOutline(CurvesOnChart)
 
             ' Αν δεν έχει τομή δεξιά-πάνω, εντάξει βάλε εκεί!
-            If b = False Then Return Legend.Placements.Auto
+            If b = False Then Return Legend.Placements.InsideTopRight
 
             ' Αν έχει τομή το δεξιά-πάνω τεταρτημόριο τότε ψάξ'το πάνω-αριστερά
             Dim TopLeft As New Geometry.Box(d * 2 + LegendHeight, d, Me.LogAxes.Width - LegendWidth - d, Me.LogAxes.Width - d)
             b = TopLeft.ToPolyline.IntersectsOutline(CurvesOnChart)
 
             ' Αν δεν έχει τομή πάνω-αριστερά βάλ'το εκεί
-            If b = False Then Return Legend.Placements.LeftTop
+            If b = False Then Return Legend.Placements.InsideTopLeft
 
             ' Σε οποιαδήποτε άλλη περίπτωση βάλ'το δεξιά-πάνω
-            Return Legend.Placements.Auto
+            Return Legend.Placements.InsideTopRight
         End Function
 
 #End Region
@@ -412,23 +412,23 @@ Namespace Global.VelmeMex.Drawings.Charts
             If Me.Axes.BoundingBox.IsPointInside(TransPoint, 0) Then
                 Select Case _Behaviour
                     Case Actions.JustBrowsing
-                        Dim LineColor As System.Drawing.Color = Black
+                        Dim LineColor As System.Drawing.Color = System.Drawing.Color.Black
                         If d IsNot Nothing Then LineColor = d.PenColor
                         _vd.SetCursor(CursorType.Pan)
                         Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, LineColor))
                     Case Actions.AddMark
                         _vd.SetCursor(CursorType.Pan)
-                        Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, Black))
+                        Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, System.Drawing.Color.Black))
                     Case Actions.AddLine
                         ' AddLine shows a vertical line across the full axes height and reads out
                         ' the current only.
                         Dim p1 As New Geometry.Point(TransPoint.X, 0)
                         Dim p2 As New Geometry.Point(TransPoint.X, Me.Axes.Height)
                         Dim l As New vdLine(Me.Document, p1.TogPoint, p2.TogPoint)
-                        l.PenColor.SystemColor = Black
+                        l.PenColor.SystemColor = System.Drawing.Color.Black
                         Garbage.Add(l)
                         _vd.SetCursor(CursorType.Pan)
-                        Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, Red, False))
+                        Garbage.AddRange(Me.GetCursorFigures(Me.Document, TransPoint, NaturalPoint, System.Drawing.Color.Red, False))
                 End Select
             Else
                 _vd.SetCursor(CursorType.Default)
@@ -439,6 +439,26 @@ Namespace Global.VelmeMex.Drawings.Charts
             Next
 
         End Sub
+
+        ''' <summary>
+        ''' The two lines of an X, each Size long, crossing at Center, in XColor. They belong to the
+        ''' document but are not added to it: the cursor draws them and throws them away.
+        ''' </summary>
+        Private Shared Function GetXMark(Document As VectorDraw.Professional.vdObjects.vdDocument,
+                                         Center As VectorDraw.Geometry.gPoint,
+                                         Size As Double,
+                                         XColor As System.Drawing.Color) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            Dim h As Double = Size / 2
+            Dim marks As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+            For Each d As Integer In {1, -1}
+                Dim line As New vdLine(New VectorDraw.Geometry.gPoint(Center.x - h, Center.y - d * h, Center.z), New VectorDraw.Geometry.gPoint(Center.x + h, Center.y + d * h, Center.z))
+                line.SetUnRegisterDocument(Document)
+                line.setDocumentDefaults()
+                line.PenColor.SystemColor = XColor
+                marks.Add(line)
+            Next
+            Return marks
+        End Function
 
         ''' <summary>
         ''' Builds an X mark at the point, a readout one text height × 1.7 below it, and a white
@@ -454,7 +474,7 @@ Namespace Global.VelmeMex.Drawings.Charts
 
             Dim Garbage As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
-            Garbage.AddRange(VelmeMex.vdUtil.Documents.GetXMark(Document, TransPoint.TogPoint, Me.Axes.AxesValuesTextHeight, XColor))
+            Garbage.AddRange(GetXMark(Document, TransPoint.TogPoint, Me.Axes.AxesValuesTextHeight, XColor))
 
             Dim Text As String = _Axes.XAxisSymbol & " = " & NaturalPoint.X.ToString("N1") & " " & _Axes.XAxisUnit
             ' N1 and N2 use the current culture, so separators vary; 1234.56 shows as "1,234.6"
@@ -471,7 +491,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             Dim MaskRectangle As VectorDraw.Professional.vdFigures.vdRect = New VectorDraw.Professional.vdFigures.vdRect(Document, l.BottomLeft.TogPoint, l.Width, l.Height, 0)
             MaskRectangle.HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties
             MaskRectangle.HatchProperties.FillMode = VectorDraw.Professional.Constants.VdConstFill.VdFillModeSolid
-            MaskRectangle.HatchProperties.FillColor.SystemColor = White
+            MaskRectangle.HatchProperties.FillColor.SystemColor = System.Drawing.Color.White
             Garbage.Add(MaskRectangle)
 
             Garbage.Add(t)
