@@ -84,7 +84,6 @@ Public Class Table : Inherits Element : Implements IVerifiable
         CheckInput()
     End Sub
 
-
     ''' <summary>
     ''' Φτιάχνει ένα πίνακα με δεδομένο πλάτος και με στήλες των οποίων τα πλάτη δίδονται.
     ''' </summary>

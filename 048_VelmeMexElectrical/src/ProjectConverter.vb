@@ -72,7 +72,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
 
         ' Only Major and Minor are compared. For example, 12.9 returns WasOlderDB, while 13.0 and
         ' later pass.
-        Dim tmpVersion As New Version(CInt(verRow("Major")), CInt(verRow("Minor")), 0, 0)
+        Dim tmpVersion As New System.Version(CInt(verRow("Major")), CInt(verRow("Minor")), 0, 0)
 
         If tmpVersion < SUPPORTED_VERSION Then
             Return Projects.ProjectConversionError.NotSupportedVersion
@@ -86,7 +86,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
         If LowerDashes Then Separator = "_"
         Return "Date " & Year(Now) & Separator &
                                     Month(Now) & Separator &
-                                    Day(Now) & "  Time " &
+                                    Microsoft.VisualBasic.DateAndTime.Day(Now) & "  Time " &
                                     Hour(Now) & Separator &
                                     Minute(Now) & Separator &
                                     Second(Now)
@@ -103,7 +103,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
         ' the appended line.
         row("COMMENT") = row("COMMENT").ToString & vbNewLine & "Was converted from: " & DBFile & " at: " & Date.Now.ToString
 
-        Dim locStrings As New LocalizedStrings("Electrical\Project_" & LanguageName(0))
+        Dim locStrings As New LocalizedStrings("Electrical\Project_" & VelmeMex.Localization.Base.LanguageName(0))
 
         Dim project As New ElectricalProject(row("PROJNAME").ToString, ElectricalStandard.HD384, "") With {
             .Code = row("PROJECTNO").ToString,

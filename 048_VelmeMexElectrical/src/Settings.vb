@@ -592,7 +592,7 @@ Public Class Settings
         Get
             ' The stored string is parsed on every read. A string that is not a valid guid makes
             ' the Guid constructor throw FormatException.
-            Return Electrical.Libraries.Cables.SharedLib().Item(New System.Guid(_DefaultlibSolarCableModelGUID.Value))
+            Return Electrical.Libraries.Cables.SharedLib()(New System.Guid(_DefaultlibSolarCableModelGUID.Value))
         End Get
         Set(ByVal value As Electrical.Libraries.Cable)
             ' Only the cable's guid is stored. Passing Nothing throws.
@@ -695,7 +695,7 @@ Public Class Settings
             _PVNetMeteringPackageGUID.Value = value.guid.ToString
         End Set
         Get
-            For Each Package In Libraries.NetMeteringPackages.SharedLib.Packages
+            For Each Package In Libraries.NetMeteringPackages.SharedLib.cga
                 ' This is the same case-insensitive lookup as PPCSupply. Each call scans the whole
                 ' shared package list.
                 If Package.guid.ToString.ToLowerInvariant = _PVNetMeteringPackageGUID.Value.ToLowerInvariant Then

@@ -29,13 +29,14 @@ Public Class CoolingSettings
     End Property
 
 
-    Public Function get_guid() As Guid Implements ISerializable.get_guid
-        Return _guid
-    End Function
-
-    Public Sub set_guid(Value As Guid) Implements ISerializable.set_guid
-        _guid = Value
-    End Sub
+    Public Property guid As Guid Implements ISerializable.guid
+        Get
+            Return _guid
+        End Get
+        Set(Value As Guid)
+            _guid = Value
+        End Set
+    End Property
 
 
     ''' <summary>

@@ -179,7 +179,7 @@ Partial Class HeatingProject
     Dim weirdWalls = Building.Elements.OfType(Of Wall).ToList().Where(Function(w) w.ConstructionType Is Nothing).ToList()
     weirdWalls.ForEach(
       Sub(w)
-        w.ConstructionType = Building.ConstructionTypes.First(Function(ct) ct.ElementType = ConstructionType.ElementTypes.Wall)
+        w.ConstructionType = Building.ConstructionTypes.First(Function(ct) ct.ElementType = ConstructionType.ElementTypes.Walls)
       End Sub)
   End Sub
 

@@ -71,7 +71,7 @@ Public Class Room
     End Sub
 
 
-    Public Property guid As Guid = System.Guid.NewGuid
+    Public Property guid As Guid = System.Guid.NewGuid Implements ISerializable.guid
     Public Property Name As String
         Get
             Return Me.ArchRoom.Name

@@ -220,8 +220,8 @@ Public Class Schedule
 				' Two vertices per hour give a flat step over the whole hour instead of a slope
 				' between hours. For example, hour 3 at 50% becomes (2, 50) to (3, 50), and the
 				' full day uses 48 vertices from x = 0 to x = 24.
-				pl.Vertexes.Add(New Geometry.Vertex(i, val, 0, 0, VelmeMex.Drawings.Constants.Polytypes.PolyPolyline))
-				pl.Vertexes.Add(New Geometry.Vertex(i + 1, val, 0, 0, VelmeMex.Drawings.Constants.Polytypes.PolyPolyline))
+				pl.Vertexes.Add(New Geometry.Vertex(i, val, 0, 0))
+				pl.Vertexes.Add(New Geometry.Vertex(i + 1, val, 0, 0))
 			Next
 			chrt.AddPolyline(pl, , Color.Red, Drawings.Constants.LineTypes.SOLID)
 		End If

@@ -280,9 +280,9 @@ Public Class UserSurface
 			' orientation. The stored value is only used for an exterior vertical surface that
 			' is not cut from another one.
 			If IsHorizontal Then
-				Return Orientations.Horizontal
+				Return Orientations.HOR
 			ElseIf Me.Contact <> SurfaceContactType.EXTERIOR Then
-				Return Orientations.NotDefined
+				Return Orientations.None
 			ElseIf Not Me.SubtractedFrom Is Nothing Then
 				Return SubtractedFrom.Orientation
 			Else

@@ -618,7 +618,7 @@ namespace VectorDraw.Professional.Dialogs
     public class VdrawDialogs
     {
         public VdrawDialogs(vdDocument doc, object owner) { }
-        public vdLineType GetLineTypeDlg(vdLineType current) { StandInDialog.NotAvailable("Line types"); return current; }
+        public vdLineType GetLineTypeDlg(vdLineType current, bool showByLayer = true) { StandInDialog.NotAvailable("Line types"); return current; }
         public VectorDraw.Professional.Constants.VdConstLineWeight GetLineWeightDlg(VectorDraw.Professional.Constants.VdConstLineWeight current) { StandInDialog.NotAvailable("Line weights"); return current; }
     }
 
@@ -627,7 +627,7 @@ namespace VectorDraw.Professional.Dialogs
     {
         public DialogResult DialogResult { get; private set; } = DialogResult.Cancel;
         public int finalSelected { get; private set; } = -1;
-        public static GetLineWeightDialog Show(vdDocument doc, object owner, VectorDraw.Professional.Constants.VdConstLineWeight current, bool showByLayer)
+        public static GetLineWeightDialog Show(vdDocument doc, object owner, VectorDraw.Professional.Constants.VdConstLineWeight current, bool showByLayer = true)
         {
             StandInDialog.NotAvailable("Line weight");
             return new GetLineWeightDialog();

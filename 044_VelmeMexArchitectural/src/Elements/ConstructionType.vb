@@ -12,7 +12,7 @@ Namespace Elements
     ''' carries the appearance of the element in plan and facade, the solar properties of its outer
     ''' surface and the transfer-function coefficients of the cooling-load method.
     ''' </summary>
-    Public Class ConstructionType
+    Partial Public Class ConstructionType
         Implements DataTypes.ISerializable, IHasErrorInfo, IHasResources
 
 #Region "Enums"

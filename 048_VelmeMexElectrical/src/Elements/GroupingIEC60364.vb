@@ -316,6 +316,20 @@ Partial Public Class GroupingIEC60364
         Return Dic(IM)
     End Function
     ''' <summary>
+    ''' The reference method as ELOT 60364 names it, in Greek letters (Β1, Γ, ...).
+    ''' </summary>
+    Public Shared Function GetInstallationMethodDescription(ByVal IM As IEC60364_InstallationMethod) As String
+        Return GetInstallationMethodGreekLetter(IM)
+    End Function
+    ''' <summary>
+    ''' The reference method as the standard names it: Greek letters for ELOT 60364, the IEC
+    ''' letters (A1 ... G) for the others.
+    ''' </summary>
+    Public Shared Function GetInstallationMethodDescription(ByVal Standard As ElectricalStandard, ByVal IM As IEC60364_InstallationMethod) As String
+        If Standard = ElectricalStandard.ELOT60364 Then Return GetInstallationMethodGreekLetter(IM)
+        Return IM.ToString()
+    End Function
+    ''' <summary>
     ''' The default 1 is the first item in the A1 list.
     ''' </summary>
     Private _InstallationMethodItemNo As New TInteger(1)

@@ -14,7 +14,7 @@ Namespace Libraries
             Me.Filename = System.IO.Path.Combine(LibraryFolder(Me.Type), f)
 
             _CharacteristicsGroups.Clear()
-            Me.Open()
+            Open(Me)
 
             For Each g In Me.Groups
                 For Each d In g.Devices

@@ -13,7 +13,7 @@ Public Class PPCSupplies
         ' Filename is assigned before Open, so a new instance is loaded from this file as it is
         ' constructed.
         Filename = Application.Current.Folders.StartupPath("libraries\ppc_supplies.lib")
-        Open()
+        Open(Me)
     End Sub
     Private Shared _SharedLib As PPCSupplies
     ''' <summary>

@@ -85,7 +85,7 @@ Namespace Reporting
 
 				' Compared by reference, so the page break goes between families and never after
 				' the last one in the list.
-				If Family IsNot _Families.ToExtendedList.LastItem Then
+				If Family IsNot _Families.LastOrDefault Then
 					Me.Content.Add(New PageBreak)
 				End If
 			Next

@@ -192,7 +192,7 @@ Public Class LuminairesList : Inherits Section : Implements IDeferredProduction
                       String.Format("{0:N0}", M.LuminousFlux),
                       String.Format("{0:N0}", M.EnergyClass),
                       String.Format("{0:N0}", M.Length),
-                      String.Format("{0:N0}", M.Width),
+                      String.Format("{0:N0}", M.Depth),
                       String.Format("{0:N0}", M.Height),
                       String.Format("{0:N2}", M.KG)})
             Next

@@ -18,7 +18,7 @@ Namespace Reports
 		Private _Doc As Document
 		Private _Strings As LocalizedStrings
 		Private _Project As ElectricalProject
-		Private _ReportSettings As Settings
+		Private _ReportSettings As VelmeMex.Reports.Settings
 		Private _Pinakes As New ExtendedList(Of Pinakas)
 
 		#Region "Implementation of the IDeferredProduction Interface"

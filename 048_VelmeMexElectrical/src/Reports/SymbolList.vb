@@ -70,7 +70,7 @@ Namespace Reports
 
             InitializeHeaderFooter()
 
-            Me.Content.Add(New Paragraph(_SymbolGroup.Name, _Doc.GetStyle(Document.Style.StyleType.Title), -1))
+            Me.Content.Add(New Paragraph(_SymbolGroup.Name, _Doc.GetStyle(Documents.Style.StyleType.Title), -1))
             Me.Content.Add(New Paragraph(" ", _Doc.GetStyle("Plain"), -1))
 
             ' Column widths 20 and 80 split the page net width: pictures take the narrow column,

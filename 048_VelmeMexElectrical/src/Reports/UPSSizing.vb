@@ -39,7 +39,7 @@ Namespace Reports
             ' Header and footer are rebuilt on every fill, so they pick up the current report
             ' settings and project name.
             InitializeHeaderFooter()
-            Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, _strings.LocalizedString("Project")))
+            Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, _strings.LocalizedString("Project"), $"{_RS.Office} {_project.Name}"))
             Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
             Content.Add(GetHeaderTable())
             Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))

@@ -339,7 +339,7 @@ Public Class BlockDiagramWithRecursion
         Dim tree As TSystem.Collections.Generic.TreeNode(Of DistributionNode) = node.ToTree
         Dim sketchTree = TreeNodeSketchBlockView(Of DistributionNode).GetFrom(tree, modelparams)
 
-        Dim listOfSketchNodes As List(Of TreeNodeSketchBlockView(Of DistributionNode)) = sketchTree.Flatten(Nothing).Cast(Of TreeNodeSketchBlockView(Of DistributionNode)).ToList
+        Dim listOfSketchNodes As List(Of TreeNodeSketchBlockView(Of DistributionNode)) = sketchTree.Flatten().Cast(Of TreeNodeSketchBlockView(Of DistributionNode)).ToList
         listOfSketchNodes.ForEach(Sub(b)
                                       dictionary.Add(b.Value, New BlockDiagramItemData(b.Value, b.TopLeftPoint, BoxW, BoxH))
                                   End Sub)
@@ -514,11 +514,11 @@ Public Class BlockDiagramWithRecursion
     Private Function GetPinakasVoltageAndMore(pinakas As Pinakas) As String
         Dim s As String = pinakas.WorkingVoltage
 
-        If Application.Current.Id = ApplicationID.ELEC_HVELEC And _BDS.ShowIkmax Then
+        If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign And _BDS.ShowIkmax Then
             s &= $" Ik={pinakas.Ik:N1}kA"
         End If
 
-        If pinakas.NodeVoltageType = Physics.Electricity.NodeTypeID.LowVoltage Then
+        If pinakas.NodeVoltageType = NodeTypeID.LowVoltage Then
             ' The reactive power replaces the active power when the capacitor kVAr exceeds the
             ' absorbed kW. The cable labels use the same rule.
             If pinakas.kVAROfCapacitors > pinakas.kWFinalAbsorbed Then

@@ -183,7 +183,7 @@ Namespace Sketches
             ' Only on the first print are the settings replaced by an A4 fit of this drawing and
             ' stored on the Pinakas. Later calls reuse them unchanged.
             If Pinakas.Dimensions.PrintSettings.NeverSetBefore Then
-                Pinakas.Dimensions.PrintSettings = Prepare.FitToA4(doc, False)
+                Pinakas.Dimensions.PrintSettings = Prepare.FitToA4(doc, False, VelmeMex.Drawings.Printing.DUnit.Milimeter)
                 Pinakas.Dimensions.PrintSettings.LegendScale = System.Math.Abs(Pinakas.Dimensions.PrintSettings.Scale)
                 Dim nLegendX_Space As Double = 40
                 Pinakas.Dimensions.PrintSettings.LegendPosition = New Point(Paper.A4Portrait.Width_mm - nLegendX_Space, 50)
@@ -484,14 +484,14 @@ Namespace Sketches
             End Select
 
             DimensionalDrawingBlock.Name = Constants.PanelBlockName
-            vdUtil.Blocks.AddBlockAndInsert(dc.Document, DimensionalDrawingBlock, New gPoint(0, 0))
+            vdUtil.Blocks.AddBlockAndInsert(dc.Document, DimensionalDrawingBlock, New gPoint(0, 0), 0, 1)
             If AddLegend Then
                 Dim lgendBl As vdBlock = Nothing
                 If Pinakas.Dimensions.PrintSettings.LegendVisible Then
                     lgendBl = GetLegendBlock(Pinakas)
 
                     lgendBl.Name = Constants.LegendBlockName
-                    Dim bb As VelmeMex.Geometry.Box = vdUtil.Documents.GetBoundingBox(dc.Document)
+                    Dim bb As VectorDraw.Geometry.Box = vdUtil.Documents.GetBoundingBox(dc.Document, False)
                     ' The legend goes to the right of the drawing, 1.1 × its width from
                     ' DocumentPosition, with its top at the drawing height. The active layer is
                     ' then set back to Document.

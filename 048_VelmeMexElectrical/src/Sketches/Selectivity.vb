@@ -78,7 +78,7 @@ Public Class Selectivity
 
     Private Sub GenerateShortCircuitLine(Chart As CharacteristicsChart, Ik As Double)
         Chart.Elements.Add(New SelectivityFigure(SelectivityFigure.types.ShortCircuitLine, New Point(Ik, 0),
-                                                      "", Drawings.Constants.LineTypes.Dashed, Color.Red))
+                                                      "", Drawings.Constants.LineTypes.Dashed, Color.Red, 0))
     End Sub
 
     Private Sub AddFormA3_Landscape(Pinakas As Pinakas, Project As ElectricalProject)
@@ -232,7 +232,7 @@ Public Class Selectivity
             ' height, e.g. 12 + 12 = 24 when both devices are missing, giving a 40 × 24 box with
             ' the label 25 above its bottom-left corner.
             p1 = StartFrom.Polar(VelmeMex.Math.Util.Pi, RECTANGLE_WIDTH / 2)
-            doc.CreateRectangle(True, , Constants.LINE_COLOR, p1, RECTANGLE_WIDTH, TotalLength)
+            doc.CreateRectangle(True, "", Constants.LINE_COLOR, p1, RECTANGLE_WIDTH, TotalLength)
 
             p1 = p1.Polar(VelmeMex.Math.Util.Pi / 2, TotalLength + 1)
             doc.CreateText(True, "+" & p.ShortName, p1, SHORTNAME_TEXT_HEIGHT, 0,

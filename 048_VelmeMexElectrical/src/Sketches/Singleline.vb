@@ -931,7 +931,7 @@ Public Class Singleline
                 Dim newNo = String.Format("{0}.{1}", m.Attribute1, i + 1)
                 GetSwitchgearMaterialvdInsert(mGroup, q, newNo)
                 Const radOfDonut As Single = 1
-                mGroup.AddFigure((_Doc.CreateDonutToDocument(True, "ONE_LINE", q.Polar(System.Math.PI, DistanceBetween), radOfDonut, PenColors.ByBlock)))
+                mGroup.AddFigure((_Doc.CreateCircle(True, PenColors.ByBlock, 0, "ONE_LINE", q.Polar(System.Math.PI, DistanceBetween), radOfDonut, True)))
             Next
             mGroup.AddFigure(_Doc.CreateLine(True, PenColors.ByBlock, 0, "ONE_LINE", insertionPoint, q))
         End If

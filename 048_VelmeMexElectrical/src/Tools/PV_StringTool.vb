@@ -285,7 +285,7 @@ Public Class PV_StringTool
 			Dim cmd As New ArchElementCommand(New UndoableChange(pvString, "Panels", panels),
 										  "Delete PV panel from string")
 			cmd.UpdatePropertyGrid = True
-			cmd.ExtraElementsToResketch = New List(Of Element) From {pvString}
+			cmd.ExtraElementsToResketch.Add(pvString)
 			RaiseEvent UndoableCommand(cmd)
 		End If
 	End Sub
@@ -311,7 +311,7 @@ Public Class PV_StringTool
 		Dim cmd As New ArchElementCommand(New UndoableChange(pvString, "Panels", panels),
 										  "Move PV panel")
 		cmd.UpdatePropertyGrid = True
-		cmd.ExtraElementsToResketch = New List(Of Element) From {pvString}
+		cmd.ExtraElementsToResketch.Add(pvString)
 		RaiseEvent UndoableCommand(cmd)
 	End Sub
 
@@ -554,7 +554,7 @@ Public Class PV_StringTool
 		' The preview applies roof placement only. Slab elevation and room are added only when the
 		' string is actually placed.
 		PlacedOnRoof(pVStringFloorPlan)
-		Return pVStringFloorPlan.GetSketch(document).Figures
+		Return pVStringFloorPlan.GetSketch(document, False, Sketcher2D.SketchType.Preview).Figures
 	End Function
 
 	Private Function GetActionDrawFigures_Delete(pt As aPoint) As List(Of vdPrimaries.vdFigure)

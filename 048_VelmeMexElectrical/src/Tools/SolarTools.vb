@@ -51,7 +51,7 @@ Namespace Tools
         Private Function GetRibbonTools() As RibbonGroup
 
             ' The initial combo values and labels come from the stored solar settings.
-            Dim solardate = SolarDate.FromDayOfYear(project.Building.SolarSettings.DayOfYear, project.Building.Latitude, project.Building.Longitude, project.Building.RefLongitude, project.Building.SolarSettings.SolarHour, project.Building.SolarSettings.SolarMinute, Application.Current.Language)
+            Dim solardate = Global.VelmeMex.Physics.SolarDate.FromDayOfYear(project.Building.SolarSettings.DayOfYear, project.Building.Latitude, project.Building.Longitude, project.Building.RefLongitude, project.Building.SolarSettings.SolarHour, project.Building.SolarSettings.SolarMinute, Application.Current.Language)
             Dim rg As New RibbonGroup("GroupSolarTools", SimpleLocalization.L("Solar tools", "Ηλιακά εργαλεία"))
 
             rg.AddTool(New Label("LabelLocationInfo", solardate.LatitudeShortLabel, solardate.LatitudeLabel))
@@ -410,7 +410,7 @@ Namespace Tools
 
             ' Only the calendar fields are needed here. Location and time play no part in day and
             ' month.
-            Dim solardate = SolarDate.FromDayOfYear(dayOfYear)
+            Dim solardate = Global.VelmeMex.Physics.SolarDate.FromDayOfYear(dayOfYear)
 
             ComboDay.Items = Enumerable.Range(1, solardate.DaysInThisMonth).ToList.Select(Function(d) New ComboboxItem(d, d.ToString, "")).ToList
             ComboDay.Value = SolarDate.FromDayOfYear(dayOfYear).Day
@@ -433,7 +433,7 @@ Namespace Tools
             Dim minute = CInt(ComboHour.Value.ToString.Split(":"c)(1))
             ' Labels are computed from the combos, not from SolarSettings, so the combos must
             ' already hold the new values.
-            Dim solardate = SolarDate.FromDayOfYear(GetDayOfYear, project.Building.Latitude, project.Building.Longitude, project.Building.RefLongitude, hour, minute, Application.Current.Language)
+            Dim solardate = Global.VelmeMex.Physics.SolarDate.FromDayOfYear(GetDayOfYear, project.Building.Latitude, project.Building.Longitude, project.Building.RefLongitude, hour, minute, Application.Current.Language)
 
             Dim altitude = _ribbonTools.Tools.Single(Function(o) o.Key = "LabelAltitude")
             altitude.Caption = solardate.AltitudeShortLabel

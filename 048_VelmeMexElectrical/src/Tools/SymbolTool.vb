@@ -360,7 +360,7 @@ Namespace Tools
             changes.Add(New UndoableChange(symbol, NameOf(symbol.TagPoint), New VelmeMex.Geometry.Point(newTag), symbol.TagPoint))
             If symbol.Floor IsNot Nothing Then
                 Dim newRoom = symbol.Floor.Building.Rooms.Where(Function(r) r.Floor Is symbol.Floor AndAlso r.Polyline.Includes(newPoint)).FirstOrDefault
-                changes.Add(New UndoableChange(symbol, NameOf(symbol.Room), newRoom, symbol.Room, "Move to new room"))
+                changes.Add(New UndoableChange(symbol, NameOf(symbol.Room), newRoom, symbol.Room, description:="Move to new room"))
             End If
             Return changes
         End Function
@@ -371,7 +371,7 @@ Namespace Tools
 
         ''' <summary>The outline of the symbol (or of its tag, when the tag is grabbed) moved by the drag.</summary>
         Public Shared Function GetMovePreview(vd As vdControls.vdFramedControl, downPoint As aPoint, currentPoint As aPoint, symbol As eSymbol) As List(Of vdFigure)
-            Dim moved As Polyline = If(IsTagGrab(downPoint, symbol), symbol.TextBBox.ToPolyline, symbol.BoundingBox.ToPolyline).GetDisplaced(New Line(downPoint, currentPoint))
+            Dim moved As VelmeMex.Geometry.Polyline = If(IsTagGrab(downPoint, symbol), symbol.TextBBox.ToPolyline, symbol.BoundingBox.ToPolyline).GetDisplaced(New VelmeMex.Geometry.Line(downPoint, currentPoint))
             Return New List(Of vdFigure) From {moved.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Gray, 0, Geometry.Polyline.ClosedFlagArgument.Closed, Nothing, False)}
         End Function
 #End Region

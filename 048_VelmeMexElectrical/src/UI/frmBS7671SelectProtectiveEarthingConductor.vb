@@ -186,7 +186,7 @@ Public Class frmBS7671SelectProtectiveEarthingConductor
         Dim uCmd = New Command()
         ' Records old and new user cable as one command, so Cancel can revert it and GetChanges
         ' can hand it to the caller.
-        uCmd.Changes.Add(New UndoableChange(_Cable.Grouping, NameOf(InputDataForPEConductors.libCablePENByUser), GridCables.ActiveRow.ListObject, _Cable.Grouping.libCablePENByUser, Nothing, ""))
+        uCmd.Changes.Add(New UndoableChange(_Cable.Grouping, NameOf(_Cable.Grouping.libCablePENByUser), GridCables.ActiveRow.ListObject, _Cable.Grouping.libCablePENByUser, Nothing, ""))
         _UndoController.AddExecute(uCmd)
 
         _Cable.CalculateCable(True, False)

@@ -152,7 +152,7 @@ Public Class frmHD384SelectCable
         ' Low-voltage boards list favourite cable types. Other boards list the shared high-voltage
         ' types.
         If _Cable.Circuit.Pinakas.NodeVoltageType = NodeTypeID.LowVoltage Then
-            Dim [lib] As New Libraries.Cables(9999)
+            Dim [lib] As New Libraries.Cables(VelmeMex.Libraries.LibraryType.User)
             [lib].ResolveFavorites(Libraries.Cables.SharedLib())
             ' If the current type is not a favourite, the user is told and the type is added to
             ' the favourites. The library is saved at once, and this is not recorded in

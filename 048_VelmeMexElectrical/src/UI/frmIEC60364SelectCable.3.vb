@@ -434,6 +434,8 @@ Partial Public Class frmIEC60364SelectCable
 
         Me.DialogResult = DialogResult.Cancel
     End Sub
+    Private ReadOnly _SeetableManager As New SeetableManager("standards/iec60364")
+
     Private Sub BtnSeetable_Click(sender As Object, e As EventArgs) Handles _
                 LabelTableImax.Click, LabelTableFactorThita3.Click, LabelTableFactorThita1.Click, LabelTableFactorThita2.Click, LabelTableFactorThita4.Click, LabelTableFactorH3.Click, LabelTableFactorH2.Click, LabelTableFactorH1.Click, LabelTableFactorG1.Click
 

@@ -217,7 +217,7 @@ Namespace UI
                 Dim planKW As Double = perCircuit(c).Sum(Function(s) s.Power)
                 changes.Add(New Undo.UndoableChange(c.Load, NameOf(c.Load.kW), planKW, c.Load.kW, Nothing, c.ToString))
             Next
-            Return New Tools.ElementCommand(changes, Text, _Pinakas, _Pinakas, Nothing, Nothing, Nothing, True)
+            Return New Tools.ElementCommand(changes, Text, _Pinakas, _Pinakas, Nothing, CType(Nothing, List(Of VelmeMex.Electrical.Elements.BusbarElement)), Nothing, True)
         End Function
     End Class
 End Namespace

@@ -233,7 +233,7 @@ Partial Public Class pnlBlockDiagram
             Case "distribution-pdf", "distribution-dwg"
                 Dim FileName As String = DrawingFileName
                 Dim FileTypes = If(cmd.ToLowerInvariant = "distribution-dwg", "DWG 2013 (*.dwg)|*.dwg|DXF 2013 (*.dxf)|*.dxf", "PDF Files (*.pdf)|*.pdf")
-                vdUtil.Documents.SaveDocumentWithDialog(_pnlDistribution.VdDocument, FileName, ActiveProject.PriorityExportFolder, FileTypes, ActiveProject.ReportSettings.DrawingsDefaultFileType)
+                vdUtil.Documents.SaveDocumentWithDialog(_pnlDistribution.VdDocument, FileName, ActiveProject.PriorityExportFolder, FileTypes, ActiveProject.ReportSettings.DrawingsDefaultFileType, FileName)
 
             Case "cut", "copy"
                 Dim copyCmd As Command = _pnlDistribution.ClipBoardCopyNodeCmd(cmd.ToLowerInvariant = "cut")

@@ -394,7 +394,7 @@ Partial Public Class pnlDistribution
 		Dim MyList = Project.ElectricalSettings.MaterialsManufacturer
 
 		Dim ProductNo As String = ActiveMaterial.LibMaterialDetails.ProductNO(MyList)
-		Dim url = ActiveMaterial.LibMaterialDetails.DataSheetLink(MyList)
+		Dim url = ActiveMaterial.LibMaterialDetails.ProductDataSheet(MyList)
 		Dim noUrl As String = L("No data sheet link is defined", "Δεν ορίστηκε ο σύνδεσμός του φύλλου δεδομένων")
 		Dim msg1 As String = L("Search for switchboard meterial  data sheet link", "Αναζήτηση συνδέσμου φύλλου δεδομένων υλικού πίνακα")
 

@@ -82,7 +82,7 @@ Public Partial Class pnlElectricalGeneral
 
         InitializeSubPanels()
         Localize(Application.Current.Language)
-        SetFont(Me, True)
+        VelmeMex.WindowsForms.Fonts.SetFont(Me, True)
         LoadProjectTree()
 
         _xControls.SetDatasource(Project.ElectricalSettings, "Electrical")
@@ -118,7 +118,7 @@ Public Partial Class pnlElectricalGeneral
     Private Sub InitializeSubPanels()
 
         _pnlProjectData = New pnlProjectData(_Project)
-        _pnlEngineers = New pnlEngineers.PanelMode.Project, _Project.Engineers, "TabGeneral", False)
+        _pnlEngineers = New pnlEngineers(pnlEngineers.PanelMode.Project, _Project.Engineers, "TabGeneral", False)
         _pnlElectricalCable = New pnlElectricalCable(_Project)
         _pnlElectricalSolar = New pnlElectricalSolar(_Project)
         _pnlElectricalNetwork = New pnlElectricalNetwork(_Project)

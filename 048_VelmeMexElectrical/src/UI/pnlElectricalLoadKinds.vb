@@ -96,7 +96,7 @@ Public Class pnlElectricalLoadKinds
         ' The layout can be initialized more than once; the check keeps a second "CriticalityName"
         ' list from being added under the same key.
         If Not layout.ValueLists.Exists("CriticalityName") Then
-            Dim vlist As ValueList = layout.ValueLists.Add("CriticalityName")
+            Dim vlist As Infragistics.Win.ValueList = layout.ValueLists.Add("CriticalityName")
             vlist.ValueListItems.Add(New Infragistics.Win.ValueListItem(LoadCriticality.LoadCriticalities.Normal_Loads, _xControls.GetString("NormalLoads")))
             vlist.ValueListItems.Add(New Infragistics.Win.ValueListItem(LoadCriticality.LoadCriticalities.Essential_Loads, _xControls.GetString("EssentialLoads")))
             vlist.ValueListItems.Add(New Infragistics.Win.ValueListItem(LoadCriticality.LoadCriticalities.Critical_Loads, _xControls.GetString("CriticalLoads")))

@@ -139,11 +139,11 @@ Partial Public Class pnlElectricalMaterials
         ComboMinCartridge.Items.Add(25)
 
         cbMCBIcn.Items.Clear()
-        MCB_I_cn.ForEach(Sub(i As Double) cbMCBIcn.Items.Add(i))
+        frmSetPinakasIcn.StandardIcn.ToList.ForEach(Sub(i As Double) cbMCBIcn.Items.Add(i))
 
 
         cbMCCBIcu.Items.Clear()
-        MCCB_I_cu.ForEach(Sub(i As Double) cbMCCBIcu.Items.Add(i))
+        frmSetPinakasIcn.StandardIcu.ToList.ForEach(Sub(i As Double) cbMCCBIcu.Items.Add(i))
 
         cbManufacturer.Items.Clear()
         ' The "-" entry maps to Neutral, meaning no default brand.

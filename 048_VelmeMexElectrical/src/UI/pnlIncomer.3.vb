@@ -194,7 +194,7 @@ Partial Class pnlIncomer
                         Dim S As New SwitchgearMaterial(Me.ActiveIncomerCircuit, M, Me._ES)
                         UndoableChanges.Add(UndoableChange.AddToList(S, Me.ActiveIncomerCircuit.Materials, Nothing, "", -1))
                     Next M
-                    Dim ElCmd As New ElementCommand(UndoableChanges, "", Me.ActivePinakas, Me.ActivePinakas, Nothing, Nothing, Nothing, False)
+                    Dim ElCmd As New ElementCommand(UndoableChanges, "", Me.ActivePinakas, Me.ActivePinakas, Nothing, CType(Nothing, List(Of VelmeMex.Electrical.Elements.BusbarElement)), Nothing, False)
                     ElCmd.ActiveBusbarElementBeforeExecution = Me.ActiveIncomerCircuit : ElCmd.ActiveBusbarElementAfterExecution = Me.ActiveIncomerCircuit
                     ' Busbar elements are reloaded, but the panels are not.
                     ElCmd.ReloadBusBarElements = True : ElCmd.ReloadPanels = False

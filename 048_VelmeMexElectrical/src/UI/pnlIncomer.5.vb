@@ -489,9 +489,9 @@ Partial Public Class pnlIncomer
                                                            {"Uc", "what_is_uc"},
                                                            {"Up", "what_is_up"}}
 
-        If TypeOf ctrl Is Label Then
+        If TypeOf ctrl Is System.Windows.Forms.Label Then
             dlg.Keys.ToList().ForEach(Sub(key)
-                                          If DirectCast(ctrl, Label).Name.Contains(key) Then
+                                          If DirectCast(ctrl, System.Windows.Forms.Label).Name.Contains(key) Then
                                               VelmeMex.Applications.Application.Current.ShowHelp($"knowledgebase/lowvoltage/surge_arresters/spd_characteristics/{dlg(key)}")
                                           End If
 

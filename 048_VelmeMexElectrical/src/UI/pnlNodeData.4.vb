@@ -82,7 +82,7 @@ Partial Public Class pnlNodeData
             .Items.Clear()
             .Items.Add(New XComboItem("-", Nothing))
             Dim myFloors As List(Of Floor) = _pnlDistribution.Project.Building.Floors.ToList
-            myFloors.ForEach(Sub(f As Floor) .Items.Add(New XComboItem(f.ShortName, f)))
+            myFloors.ForEach(Sub(f As Floor) .Items.Add(New XComboItem(f.Name, f)))
         End With
 
         CbInstType.Items.Clear()

@@ -235,7 +235,7 @@ Public Class pnlPinakasBOQ
                 '...Ορισμός RibbonTab
                 _toolSet.Ribbon.AddTabs(New Toolsets.RibbonTab() _
                                         {
-                                            New Toolsets.RibbonTab("TabElectricalDistribution")
+                                            New Toolsets.RibbonTab("TabElectricalDistribution", "")
                                         })
                 '...Ορισμός RibbonGroups
                 _toolSet.Ribbon.Tab("TabElectricalDistribution").AddGroups(New Toolsets.RibbonGroup() _
@@ -250,7 +250,7 @@ Public Class pnlPinakasBOQ
 
     Public Sub UpdateMyToolset(ToolKey As String, e As VelmeMex.WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         ' The tool key and state arguments are not used; the whole toolset is re-sent.
-        RaiseEvent UpdateVisualisedToolset(ToolSet)
+        RaiseEvent UpdateVisualisedToolset(ToolSet, False)
     End Sub
 
     ''' <summary>
@@ -312,7 +312,7 @@ Public Class pnlPinakasBOQ
 #Region " Control Implementation Setting up "
     Private Sub EnableDisableTools()
         _pnlDistribution.EnableDisableTools()
-        RaiseEvent UpdateVisualisedToolset(ToolSet.Ribbon)
+        RaiseEvent UpdateVisualisedToolset(ToolSet.Ribbon, False)
 
     End Sub
 

@@ -249,7 +249,7 @@ Public Class pnlRiser
       Case "distribution-pdf", "distribution-dwg"
         Dim FileName As String = DrawingFileName
         Dim FileTypes = If(cmd.ToLowerInvariant = "distribution-dwg", "DWG 2013 (*.dwg)|*.dwg|DWG 2010 (*.dwg)|*.dwg|DWG 2007 (*.dwg)|*.dwg|DWG 2004 (*.dwg)|*.dwg|DWG 2000 (*.dwg)|*.dwg|DWG 12 (*.dwg)|*.dwg|DXF 2013 (*.dxf)|*.dxf|DXF 2010 (*.dxf)|*.dxf|DXF 2004 (*.dxf)|*.dxf|DXF 2000 (*.dxf)|*.dxf|DXF 12 (*.dxf)|*.dxf", "PDF Files (*.pdf)|*.pdf")
-        Dim res = vdUtil.Documents.SaveDocumentWithDialog(_pnlDistribution.VdDocument, FileName, ActiveProject.PriorityExportFolder, FileTypes, ActiveProject.ReportSettings.DrawingsDefaultFileType)
+        Dim res = vdUtil.Documents.SaveDocumentWithDialog(_pnlDistribution.VdDocument, FileName, ActiveProject.PriorityExportFolder, FileTypes, ActiveProject.ReportSettings.DrawingsDefaultFileType, FileName)
 
         ' Explorer is opened only when the save dialog ends with OK.
         If res = DialogResult.OK Then

@@ -28,7 +28,7 @@ Public Class AshraeLegacyFunctions
         Dim windowOrientation As Orientations = window.Orientation
         Dim windowAngle As Double = VelmeMex.Geometry.Coordinates.GetAngle(windowOrientation)
 
-        If window.Orientation = Orientations.Ground Then
+        If window.Orientation = Orientations.None Then
             Return New Hourly24Values(0.0)
         Else
 
@@ -261,7 +261,7 @@ Public Class AshraeLegacyFunctions
 
         'If the wall is in ground then they have no orientation
         'Then the heat gain from the wall is 0
-        If wallOrRoof.Orientation = Orientations.Unspecifed Then
+        If wallOrRoof.Orientation = Orientations.None Then
 
             Return New Hourly24Values(qaHourly)
 

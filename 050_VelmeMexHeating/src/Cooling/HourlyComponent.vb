@@ -54,7 +54,7 @@ Namespace Cooling
     <DebuggerDisplay("Month: {Month}, Key: {Key}, {Name}, ({HourlyValuesDebugStringN1})")>
     Public Class HourlyComponent
         Implements VelmeMex.DataTypes.ISerializable
-        Public Property guid As Guid = Guid.NewGuid
+        Public Property guid As Guid = Guid.NewGuid Implements VelmeMex.DataTypes.ISerializable.guid
         Protected _Month As New TInteger
         Protected _Room As Object ' Room
         Protected _Flat As Object    ' VelmeMex.Heating.Elements.Flat

@@ -114,7 +114,7 @@ Namespace Cooling
         ''' <summary>
         ''' Read-only, so the serialization key can only be given through the constructor.
         ''' </summary>
-        Public ReadOnly Property key As String Implements ISerializable.Key
+        Public ReadOnly Property key As String
             Get
                 Return _Key.Value
             End Get

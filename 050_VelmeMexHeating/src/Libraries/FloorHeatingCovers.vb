@@ -63,7 +63,7 @@ Public Class FloorHeatingCovers
     ''' Convert library default unit to a new unit
     ''' </summary>
     ''' <param name="ToUnit">new unit</param>
-    Public Sub ConvertUnit(ToUnit As Int32)
+    Public Sub ConvertUnit(ToUnit As Int32) Implements ILibraryWithUnits.ConvertUnit
         ' The unit is changed before the views are refreshed, so the refresh shows values in the
         ' new unit.
         Units.setUnit(ToUnit)
@@ -73,7 +73,7 @@ Public Class FloorHeatingCovers
     ''' <summary>
     ''' Update views with units
     ''' </summary>
-    Public Sub UpdateViewUnits()
+    Public Sub UpdateViewUnits() Implements ILibraryWithUnits.UpdateViewUnits
         Units.UpdateObjectViewUnits(Me)
     End Sub
 

@@ -165,11 +165,11 @@ Namespace Libraries
 			Next
 		End Sub
 
-		Public Sub ConvertUnit(ByVal ToUnit As Integer)
+		Public Sub ConvertUnit(ByVal ToUnit As Integer) Implements ILibraryWithUnits.ConvertUnit
 			Units.setUnit(ToUnit, False)
 			Units.UpdateObjectViewUnits(Me)
 		End Sub
-		Public Sub UpdateViewUnits()
+		Public Sub UpdateViewUnits() Implements ILibraryWithUnits.UpdateViewUnits
 			Units.UpdateObjectViewUnits(Me)
 		End Sub
 

@@ -309,7 +309,7 @@ Public Class AirDiffuserTool
 
 #Region "PropertyGrid"
 
-    Public Sub InitializePropertyGrid(ByVal proGrid As XPropertyGrid, ByVal Selection As System.Collections.Generic.List(Of Element))
+    Public Sub InitializePropertyGrid(ByVal proGrid As XPropertyGrid, ByVal Selection As System.Collections.Generic.List(Of Element)) Implements ITool.InitializePropertyGrid
         proGrid.Initialize(New String() {}, True, False)
         If Selection.Count = 1 Then
             ' With a single selection, that element must be an AirDiffuser or the conversion

@@ -26,7 +26,7 @@ Imports VectorDraw.Professional.vdPrimaries
 
 Namespace Tools
 	Public Class DXAirConditionerTool
-		Implements ITool
+		Implements ITool, VelmeMex.Architectural.Tools.IToolWithPropertyGrid
 
 #Region "Private fields"
 		Protected mouseUpEventArgs As MouseEventArgs
@@ -184,7 +184,7 @@ Namespace Tools
 			RaiseEvent Deactivate(Nothing)
 		End Sub
 
-		Public Sub UpdateMyToolset(toolkey As String, e As Toolsets.ToolStateChangedEventArgs) Implements ITool.UpdateToolSet
+		Public Sub UpdateMyToolset(toolkey As String, e As Toolsets.ToolStateChangedEventArgs) Implements ITool.UpdateMyToolset
 			' The toolset state is updated first, so later reads of AutoRotate, HGAngle and
 			' HGWallSnapOffset see the new value.
 			Toolset.UpdateToolState(toolkey, e)
@@ -347,10 +347,10 @@ Namespace Tools
 			Return False
 		End Function
 
-		Public Sub MouseLeave(e As System.EventArgs, ByRef cancel As Boolean)
+		Public Sub MouseLeave(e As System.EventArgs, ByRef cancel As Boolean) Implements ITool.MouseLeave
 		End Sub
 
-		Public Sub InitializePropertyGrid(proGrid As VelmeMex.WindowsForms.XPropertyGrid, Selection As System.Collections.Generic.List(Of VelmeMex.Architectural.Elements.Element)) Implements VelmeMex.Architectural.Tools.IToolWithPropertyGrid.InitializePropertyGrid
+		Public Sub InitializePropertyGrid(proGrid As VelmeMex.WindowsForms.XPropertyGrid, Selection As System.Collections.Generic.List(Of VelmeMex.Architectural.Elements.Element)) Implements ITool.InitializePropertyGrid, VelmeMex.Architectural.Tools.IToolWithPropertyGrid.InitializePropertyGrid
 			' The property list is chosen by the tool's Type, not by the type of the selected
 			' element. Only a split system gets the Indoor properties, and only split systems and
 			' outdoor units get the efficiency and consumption rows.

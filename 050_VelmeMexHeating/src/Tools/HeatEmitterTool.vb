@@ -302,7 +302,7 @@ Namespace Tools
 		''' slab elevation read only these lists, so a floor change needs a new Activate. The
 		''' per-type default elevation is set without raising UpdateVisualisedToolset.
 		''' </summary>
-		Public Sub Activate(Optional ToolActivationArgs As Object = Nothing)
+		Public Sub Activate(Optional ToolActivationArgs As Object = Nothing) Implements ITool.Activate
 			SetCursor(CursorType.Arrow)
 			
 			_Rooms = ActiveProject.Rooms(Nothing, MyBuilding.ActiveFloor)

@@ -209,7 +209,7 @@ Namespace Tools
             RaiseEvent Deactivate(Nothing)
         End Sub
 
-        Public Sub UpdateMyToolset(toolkey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs)
+        Public Sub UpdateMyToolset(toolkey As String, e As WindowsForms.Toolsets.ToolStateChangedEventArgs) Implements Architectural.Tools.ITool.UpdateMyToolset
             Toolset.UpdateToolState(toolkey, e)
 
             Select Case toolkey.ToLowerInvariant
@@ -691,7 +691,7 @@ Namespace Tools
         Private Shared Function SelectModel(hgen As Elements.HeatGenerator) As VelmeMex.Products.Model
             Dim cat As VelmeMex.Products.Categories = VelmeMex.Products.Manager.Instance.GetModelCategory(hgen.ProductModel)
             Dim tables As IEnumerable(Of VelmeMex.Products.ModelTable) = hgen.Project.GetProductTables(cat)
-            Dim frmModels As New Products.UI.frmSelectProjectProducts(cat, tables, hgen.Project)
+            Dim frmModels As New VelmeMex.Products.UI.frmSelectProjectProducts(cat, tables, hgen.Project)
 
             If frmModels.ShowDialog(hgen.ProductModel) = DialogResult.OK Then
                 Return frmModels.SelectedModel

@@ -47,12 +47,12 @@ Public Class frmProjectObjectsLegendSettings
         Icon = Imaging.Utils.GetIcon("common\checklist_16.png", -1)
 
     End Sub
-    Public Sub Localize(Language As String) Implements Localization.ILocalizable.Localize
+    Public Sub Localize(Language As String) Implements WindowsForms.ILocalizable.Localize
         XControls.Localize(Language)
         Text = Me("Title")
 
     End Sub
-    ReadOnly Property ResxFiles As List(Of String) Implements Localization.ILocalizable.ResxFiles
+    ReadOnly Property ResxFiles As List(Of String) Implements WindowsForms.ILocalizable.ResxFiles
         Get
             Return Localization.ResourceFiles.GetResxFiles(Name)
         End Get

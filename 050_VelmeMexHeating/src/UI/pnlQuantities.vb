@@ -154,7 +154,7 @@ Namespace UI
 #End Region
 
 #Region "Resources"
-    ReadOnly Property ResxFiles As List(Of String)
+    ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
       Get
         Return Localization.ResourceFiles.GetResxFiles(Name)
       End Get

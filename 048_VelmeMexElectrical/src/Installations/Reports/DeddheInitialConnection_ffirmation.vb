@@ -150,11 +150,11 @@ Namespace Installations.Reports
 			' Each width array sums to 100, for example 25 + 28 + 8 + 39 = 100. The number of
 			' strings passed to AddCells must match the number of columns, with label and value
 			' cells alternating.
-			Dim table2 As New Table(document.Sections(0).PageNetWidth, {13.5, 86.5})
+			Dim table2 As New Table(document.Sections(0).PageNetWidth, {13.5F, 86.5F})
 			table2.AddCells({"ΠΡΟΣ(1):", f(AffirmateTo)}, text9Style,,,,, 0.01, 0.01, 0.01, 0.01, big, 0.05, 0.05, 0.05)
 
 			' The first column matches table2's 13.5 so the labels line up down the form.
-			Dim table3 As New Table(document.Sections(0).PageNetWidth, {13.5, 35.1, 10.8, 40.6})
+			Dim table3 As New Table(document.Sections(0).PageNetWidth, {13.5F, 35.1F, 10.8F, 40.6F})
 			table3.AddCells({"Ο – Η Όνομα:", f(FirstName), "Επώνυμο", f(LastName)}, text6Style,,,,, 0.01, 0.01, 0.01, 0.01, big, 0.05, 0.05, 0.05)
 
 			Dim table4 As New Table(document.Sections(0).PageNetWidth, {25, 75})

@@ -38,7 +38,7 @@ Public Class DeddheModificationRequestTables
 
             'Update grid from form data
             Dim table = formData.Fields.Single(Function(f) f.Name = key).Value
-            grid.DataSource = table.ToDatatable(vbTab, vbCrLf)
+            grid.DataSource = VelmeMex.Data.Datatables.ToDatatable(table, vbTab, vbCrLf)
         End Sub
 
         Private Sub InitializeGrid()

@@ -153,7 +153,7 @@ Public Class Deddhe_Request_A
         Dim cellTitleStyleNoSpace As New Style("ArialNoSpace", Style.StyleType.Custom, "Arial", 9, Style.HorizontalAlignments.Left, False, False, False)
 
         ' A one-column table whose single weight is 100, holding the operator's logo.
-        Dim t As New Documents.Table(doc.Sections(0).PageNetWidth, {100.0})
+        Dim t As New Documents.Table(doc.Sections(0).PageNetWidth, {100.0F})
 
         ' The image path is resolved every time the document is built.
         Dim fileName As String = Imaging.Utils.LocateImageFile("pictures\electrical\DEDDHE_logo.jpg")

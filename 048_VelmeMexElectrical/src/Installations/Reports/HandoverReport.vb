@@ -201,7 +201,7 @@ Namespace Installations.Reports
         End Sub
 
         Private Function GetTitle(currentPage As Integer, totalPages As Integer) As Table
-            Dim titleTable As New Table(PageNetWidth, {33.3, 33.3, 33.4})
+            Dim titleTable As New Table(PageNetWidth, {33.3F, 33.3F, 33.4F})
 
             titleTable.AddCell(GetFirstPageTitle(currentPage, totalPages), aHorizontalAlignment:=-1, aVerticalAlignment:=Style.VerticalAlignments.Middle, colspan:=3).Border = 0
 

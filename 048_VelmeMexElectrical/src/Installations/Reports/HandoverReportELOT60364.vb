@@ -227,7 +227,7 @@ Public Class HandoverReportELOT60364
         ' 23 columns: one for the category label, two for the item name, 17 for rooms, then count,
         ' lighting & devices kW and machines kW. Every header, data and footer row must fill
         ' exactly 23 columns, counting cells spanned from rows above.
-        Dim table As Table = New Table(PageNetWidth, {4.5, 6.5, 6.4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4, 4.3, 4.6, 5.7})
+        Dim table As Table = New Table(PageNetWidth, {4.5F, 6.5F, 6.4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4F, 4.3F, 4.6F, 5.7F})
         table.Cell_ActiveStyle = Arial7
         Dim RowCount As Integer = If(IsMainSymbolPage, MAX_ROWS_MAIN_PAGE, MAX_ROWS_NEXT_PAGE)
         '''μεταβλητές που αφροούν το ύψος των γραμμών για την ΚΗΕ

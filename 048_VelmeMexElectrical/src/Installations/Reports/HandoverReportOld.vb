@@ -171,7 +171,7 @@ Public Class HandoverReportOld : Inherits Documents.Section
                                Optional ByVal IsMainSymbolPage As Boolean = True,
                                Optional ByVal IsFirstPage As Boolean = True) As Documents.Table
 
-        Dim table As New Documents.Table(PageNetWidth, {4.5, 6.5, 6.4, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.1, 4.7})
+        Dim table As New Documents.Table(PageNetWidth, {4.5F, 6.5F, 6.4F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.1F, 4.7F})
         table.Cell_ActiveStyle = Arial7
 
         Dim RowsCount As Integer = 26

@@ -28,7 +28,7 @@ Namespace Installations.Reports
             ' There are fifteen column widths, and they sum to 100. Every heading row below must
             ' fill exactly these 15 column slots. Adding or removing a width means changing the
             ' spans in every case and the 15 used on the first-page rows.
-            Dim TW As New Documents.Table(PageNetWidth, {4, 20, 7, 5, 5, 5, 5, 7, 5, 7, 5, 5, 5, 7.5, 7.5})
+            Dim TW As New Documents.Table(PageNetWidth, {4F, 20F, 7F, 5F, 5F, 5F, 5F, 7F, 5F, 7F, 5F, 5F, 5F, 7.5F, 7.5F})
             With TW
 
                 .Cell_ActiveStyle = Arial7

@@ -238,11 +238,11 @@ Namespace Installations.Reports
                 Select Case _IP.AccordingToIndex
                     Case Installations.InspectionProtocol.Norm.ELOT60364
                         .AddCell("<b>Αρχικός έλεγχος </b>",, , , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                     Case Installations.InspectionProtocol.Norm.ELOTHD384
                         .AddCell("<b>Αρχικός έλεγχος *</b>" & vbCrLf &
                                  "<sub>(*) Με τους περιορισμούς της παραγράφου 5 του άρθρου 6</sub>",,, , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                        .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEInitialInspection),,, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                     Case Installations.InspectionProtocol.Norm.KEHE
                         ' KEHE prints no initial-inspection row. Two empty cells fill that row, so
                         ' the following label/checkbox pairs stay in their columns.
@@ -252,9 +252,9 @@ Namespace Installations.Reports
                 ' This runs after the norm-specific row, so those cells lose their borders too.
                 .ClearBorders()
                 .AddCell("<b>Τακτικός Επανέλεγχος </b>",,, , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDERegularInspection),, , Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDERegularInspection),, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                 .AddCell("<b>Έκτακτος έλεγχος </b>",,, , Style.VerticalAlignments.Middle, , , 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
-                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection),, , Element.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0.0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
+                .AddCell(CheckBox(_YDE.CheckType = Installations.YDE.YDECheckType.NewYDEExtraOrdinaryInspection),, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, , , 0.0, 0.0, 0, 0.0, 0.05, 0.05, 0.05, 0.05)
                 .AddCell("<b>Αιτία έκτακτου ελέγχου:</b>",, , , Style.VerticalAlignments.Middle, 2, 1, 0, 0, 0, 0, 0.05, 0.05, 0.4, 0.05)
                 Dim s = "(προσδιορίστε)..............................................."
                 ' The reason prints only for an extraordinary inspection with a reason filled in.

@@ -736,7 +736,7 @@ Public Class pnlInstallationsGeneral
         document.AddDefaultStylesForElectrical()
         document.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
         document.IsWatermarked = VelmeMex.Licensing.License.Instance.Restrictions.WatermarkedReports
-        document.Sections.Add(New YDKE(document, _Project))
+        document.Sections.Add(New Installations.Reports.YDKE(document, _Project))
 
         document.Title = document.Sections(0).Title
         document.Sections.Item(0).ForceEvenPageCount = False
@@ -821,7 +821,7 @@ Public Class pnlInstallationsGeneral
         document.AddDefaultStylesForElectrical()
         document.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
         document.IsWatermarked = VelmeMex.Licensing.License.Instance.Restrictions.WatermarkedReports
-        document.Sections.Add(New InspectionProtocol(document, _Project))
+        document.Sections.Add(New Installations.Reports.InspectionProtocol(document, _Project))
         document.Title = document.Sections(0).Title
         document.Sections.Item(0).ForceEvenPageCount = False
         Dim pdfConverter As New Documents.PDFConverter_UI

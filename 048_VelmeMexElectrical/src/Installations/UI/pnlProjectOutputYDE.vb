@@ -215,8 +215,8 @@ Partial Public Class pnlProjectOutputYDE
         Dim nodeFolder = Treeview.GetTreeNode("Folder-YDE2004", "Παλαιά Έντυπα ΥΔΕ (πριν την 8.10.2021)", "Folder", Nothing)
 
         Dim sections As List(Of Section) = New List(Of Section) From {
-            New YDE(_Document, _Project),
-            New InspectionProtocol(_Document, _Project),
+            New Installations.Reports.YDE(_Document, _Project),
+            New Installations.Reports.InspectionProtocol(_Document, _Project),
             New HandoverReportOld(_Document, _Project)
         }
 
@@ -242,7 +242,7 @@ Partial Public Class pnlProjectOutputYDE
         Dim nodeFolderYDKE = Treeview.GetTreeNode($"Folder-YDKE", $"ΥΔΚΕ", "Folder", Nothing)
 
         ' Φάκελος ΥΔΚΕ, αρχείο Τεύχους και αρχείο με υπολογιστικούς πίνακες
-        nodeFolderYDKE.Nodes.Add(GetSectionTreenode(New YDKE(_Document, _Project)))
+        nodeFolderYDKE.Nodes.Add(GetSectionTreenode(New Installations.Reports.YDKE(_Document, _Project)))
         nodeFolderYDKE.Nodes.Add(GetSectionTreenode(New YDKETables(_Document, _Project)))
         Return nodeFolderYDKE
     End Function

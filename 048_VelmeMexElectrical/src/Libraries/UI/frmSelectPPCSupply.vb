@@ -43,7 +43,7 @@ Public Class frmSelectPPCSupply
         Dim VoltageLib As PPCSupplies = PPCSupplies.SharedLib()
 
         ' From here on the grid layout events have already run, so the columns and grouping exist.
-        GridSupplies.DataSource = VoltageLib.Item(Voltage)
+        GridSupplies.DataSource = VoltageLib(Voltage)
         ' Expands every group so the preselected supply is visible under its phase group.
         GridSupplies.Rows.ExpandAll(True)
 

@@ -106,7 +106,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
 
     Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
-            Return ResourceFiles.GetResxFiles("ElectricalInstallations\" & Name)
+            Return VelmeMex.Localization.ResourceFiles.GetResxFiles("ElectricalInstallations\" & Name)
         End Get
     End Property
 

@@ -483,7 +483,7 @@ Partial Public Class pnlLibSwitchgearMaterials
             ' and "picFile" gives "File". Each picture box name must therefore match a Material
             ' column name.
             Dim strColName As String = Mid(p.Name, 4)
-            Dim fileName As String = CStr(Material.Item(strColName))
+            Dim fileName As String = CStr(Material(strColName))
             ' Cleared first so a missing or unreadable image leaves the box empty instead of
             ' showing the previous material's picture. Load errors are ignored.
             p.Image = Nothing

@@ -188,7 +188,7 @@ Partial Public Class pnlLibSwitchgearMaterials
             'Load the Voltage Applications
             Dim v As VelmeMex.Models.CategoryMultilingual
             Dim VoltNode As TreeNode
-            For Each v In VoltageCategories.SharedLib
+            For Each v In VoltageCategories.SharedLib.VoltageCategories
                 VoltNode = MyTree.Nodes.Add("V:1",
                                             If(VelmeMex.Applications.Application.Current.Language = "Greek", CType(v, VelmeMex.Models.Category).Name, v.NameEnglish), "Common\folder_16.png", "Common\folder_16.png")
                 VoltNode.Tag = v
@@ -204,7 +204,7 @@ Partial Public Class pnlLibSwitchgearMaterials
         End If
 
         'For a VoltageApplication Node we load the relevant MaterialCategories for this VoltageApplication
-        If Node.Tag.GetType Is GetType(CategoryMultilingual) Then
+        If Node.Tag.GetType Is GetType(VelmeMex.Models.CategoryMultilingual) Then
             Dim s As VelmeMex.Models.CategoryMultilingual = DirectCast(Node.Tag, VelmeMex.Models.CategoryMultilingual)
             For Each m As MaterialCategory In _libSwitchgearMaterials.MaterialCategories.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)
                 ' Dummy categories appear only to users who can edit.
@@ -254,7 +254,7 @@ Partial Public Class pnlLibSwitchgearMaterials
         Me._ActiveMaterial = Nothing
 
         'Now if the user selects a VoltageApplication Node we show the relevant MaterialCategories for this VoltageApplication
-        If e.Node.Tag.GetType Is GetType(CategoryMultilingual) Then
+        If e.Node.Tag.GetType Is GetType(VelmeMex.Models.CategoryMultilingual) Then
             Dim Voltage As VelmeMex.Models.CategoryMultilingual = DirectCast(e.Node.Tag, VelmeMex.Models.CategoryMultilingual)
             Me._xGridCategories.Datasource = _libSwitchgearMaterials.GetMaterialCategories(Voltage)
             Me.GridCategories.Text = e.Node.Text

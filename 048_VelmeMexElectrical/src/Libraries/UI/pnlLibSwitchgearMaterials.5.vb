@@ -424,7 +424,27 @@ Partial Public Class pnlLibSwitchgearMaterials
         e.Row.Cells("UNBOUND_Image").Value = GetMaterialImage(Fav)
     End Sub
 
-    Private Function GetMaterialImage(fav As Favorite(Of Material)) As Image
+    ''' <summary>
+    ''' The column of a detail row that holds the manufacturer's product number; a detail has a
+    ''' product of that manufacturer when it is filled.
+    ''' </summary>
+    Private Function GetManufacturerNamesColumn(manufacturer As Material.Manufacturers) As String
+        Return $"{manufacturer}ProductNo"
+    End Function
+
+    ''' <summary>
+    ''' Marks the row's cells of a manufacturer that has a product for this detail, so that the
+    ''' manufacturers a detail is available from stand out in colour.
+    ''' </summary>
+    Private Sub SetManufacturerColumns(row As Infragistics.Win.UltraWinGrid.UltraGridRow, manufacturer As Material.Manufacturers)
+        For Each column As Infragistics.Win.UltraWinGrid.UltraGridColumn In row.Band.Columns
+            If column.Key.StartsWith(manufacturer.ToString(), StringComparison.OrdinalIgnoreCase) Then
+                row.Cells(column.Key).Appearance.BackColor = Color.PaleGreen
+            End If
+        Next
+    End Sub
+
+    Private Function GetMaterialImage(fav As Favorite(Of Material)) As System.Drawing.Image
         ' The Bravotix build loads BravotixImage instead of Image. Both paths are relative to the
         ' SwitchgearMaterials folder.
         If ForBravotix Then

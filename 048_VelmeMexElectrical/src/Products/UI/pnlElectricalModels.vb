@@ -172,7 +172,7 @@ Public Class pnlElectricalModels
             Me._xModels.AllowRowReorder = True
             Me._xModels.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(True)
             Me._xModels.Datasource = Manager.Instance.GetModelsDatasource(pnlProducts.CurrentTable)
-            Me._xModels.Localize(pnlProducts.Language, True)
+            Me._xModels.Localize(VelmeMex.Applications.Application.Current.Language, True)
             ' Groups are cleared first so that repeated updates do not stack duplicate groupings.
             Grids.ClearGroups(Me.GridModels.DisplayLayout)
             For Each p In pnlProducts.CurrentTable.ModelGroupProperties

@@ -28,7 +28,7 @@ Namespace Libraries.UI
         End Property
 
         Private _Locked As Boolean = False
-        Public Property Locked As Boolean Implements WindowsForms.ILocalizable.Locked
+        Public Property Locked As Boolean
             Get
                 Return _Locked
             End Get
@@ -534,7 +534,7 @@ Namespace Libraries.UI
             ' The form is reused, but its tables are reset each time because the project's pipes
             ' may have changed since the last call.
             If _frmSelectPipeFromProject Is Nothing Then
-                _frmSelectPipeFromProject = New Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.FlexiblePipes, _project.FlexiblePipes, _project)
+                _frmSelectPipeFromProject = New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.FlexiblePipes, _project.FlexiblePipes, _project)
             Else
                 _frmSelectPipeFromProject.ProductTables = _project.FlexiblePipes
             End If

@@ -814,7 +814,7 @@ Public Class pnlLibFloorHeatingSystems
     ''' Drop coordinates arrive in screen space and must be converted before hit-testing.
     ''' </summary>
     Private Sub MyTree_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyTree.DragDrop
-        Dim T As TreeView = CType(sender, TreeView)
+        Dim T As System.Windows.Forms.TreeView = CType(sender, System.Windows.Forms.TreeView)
         Dim pt As Point = New Point(e.X, e.Y)
         pt = T.PointToClient(pt)
 
@@ -923,7 +923,7 @@ Public Class pnlLibFloorHeatingSystems
     ''' land only on categories or library roots; systems may land on any remaining node.
     ''' </summary>
     Private Sub MyTree_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyTree.DragOver
-        Dim T As TreeView = CType(sender, TreeView)
+        Dim T As System.Windows.Forms.TreeView = CType(sender, System.Windows.Forms.TreeView)
         Dim pt As Point = New Point(e.X, e.Y)
         pt = T.PointToClient(pt)
         e.Effect = DragDropEffects.None

@@ -317,7 +317,7 @@ Partial Public Class pnlAirDiffuserModelSpecific
     End Property
     Public ReadOnly Property Icon() As String Implements IModelSpecificPanel.Icon
         Get
-            Return VelmeMex.Products.Manager.Instance.GetImageName(VelmeMex.Products.Categories.HeatingEmmiterDraw)
+            Return VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.HeatingEmmiterDraw)
         End Get
     End Property
     Public ReadOnly Property HasNavigator() As Boolean Implements IModelSpecificPanel.HasNavigator

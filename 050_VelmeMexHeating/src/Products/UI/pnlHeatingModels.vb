@@ -213,7 +213,7 @@ Public Class pnlHeatingModels
 
 #Region " Localize "
 
-    Public Sub Localize(ByVal Language As String)
+    Public Sub Localize(ByVal Language As String) Implements WindowsForms.ILocalizable.Localize
         Call ChangeUnitLabelsToProjectUnits(pnlProducts.Units, Me)
         ΧControls.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(False)
         ΧControls.Localize(Language)

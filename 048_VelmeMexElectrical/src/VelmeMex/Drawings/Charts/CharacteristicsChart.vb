@@ -176,7 +176,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             Dim LegendHeight As Double = Me.Legend.PrecalculatedHeight
             ' d is the margin kept between the legend box and the axes edges, converted to natural
             ' units.
-            Dim d As Double = Geometry.Unit.GetNaturalValuefromString("1udmm", Document)
+            Dim d As Double = 1.0 ' one drawing millimetre: the chart is drawn in millimetres
 
             ' Γεμίζει τη λίστα με τις καμπύλες που έχουν θέση πάνω στο διάγραμμα
             Dim CurvesOnChart As New List(Of Geometry.Polyline)
@@ -439,6 +439,15 @@ Namespace Global.VelmeMex.Drawings.Charts
             Next
 
         End Sub
+
+        ''' <summary>
+        ''' Height of the title text, twice that of the axes' values.
+        ''' </summary>
+        Public ReadOnly Property TitleHeight As Double
+            Get
+                Return Me.Axes.AxesValuesTextHeight * 2
+            End Get
+        End Property
 
         ''' <summary>
         ''' The two lines of an X, each Size long, crossing at Center, in XColor. They belong to the
