@@ -209,6 +209,15 @@ Public Class Style
             Return _IndentRight
         End Get
     End Property
+    ''' <summary>
+    ''' Width (cm) of the borders of table cells written in this style, for tables that take their
+    ''' borders from the style (Table.Cell_ActiveBorderWidth).
+    ''' </summary>
+    Public Property BorderWidth As Single = 0.02F
+    ''' <summary>
+    ''' Colour of those borders (Table.Cell_ActiveBorderColor); the converters draw borders black.
+    ''' </summary>
+    Public Property BorderColor As Color = Color.Black
     Public Property ForeColor() As Color
         Get
             Return _ForeColor

@@ -49,6 +49,15 @@ Public Class Table : Inherits Element : Implements IVerifiable
     Public Cell_ActiveHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Left
     Public Cell_ActiveVerticalAlignment As Style.VerticalAlignments = Style.VerticalAlignments.Middle
     Public Cell_ActiveBackColor As System.Drawing.Color = Nothing
+    ''' <summary>
+    ''' Border width (cm) of the cells added next where AddCell is left at its default width; a
+    ''' negative value keeps the widths each AddCell call gives.
+    ''' </summary>
+    Public Cell_ActiveBorderWidth As Single = -1
+    ''' <summary>
+    ''' Border colour asked for the cells added next (the converters draw borders black).
+    ''' </summary>
+    Public Cell_ActiveBorderColor As System.Drawing.Color = Nothing
 
 
     ''' <summary>
@@ -406,6 +415,13 @@ Public Class Table : Inherits Element : Implements IVerifiable
 
 
         Dim c As New Cell(text, style, backcolor, aHorizontalAlignment, aVerticalAlignment, colspan, rowspan, nBorderTop, nBorderBottom, nBorderLeft, nBorderRight, nPaddingTop, nPaddingBottom, nPaddingLeft, nPaddingRight)
+        ' Borders left at the default 0.02 take the active border width when one is set.
+        If Cell_ActiveBorderWidth >= 0 Then
+            If nBorderTop = 0.02F Then c.BorderTop = Cell_ActiveBorderWidth
+            If nBorderBottom = 0.02F Then c.BorderBottom = Cell_ActiveBorderWidth
+            If nBorderLeft = 0.02F Then c.BorderLeft = Cell_ActiveBorderWidth
+            If nBorderRight = 0.02F Then c.BorderRight = Cell_ActiveBorderWidth
+        End If
         ' -1 means FixedHeight stays at its default of 0.
         If nFixedHeight <> -1 Then c.FixedHeight = nFixedHeight
         c.TextOrientation = nTextOrientation

@@ -98,7 +98,7 @@ Public Class FCUModel
     ''' Water inlet port on the left side. Its position values are in the ModelConnection's own
     ''' units, the same as those passed when the spigot connections are built.
     ''' </summary>
-    Dim _LeftWaterInlet As New ModelConnection(ModelConnection.Sides.Left, 50, 460d, 15)
+    Dim _LeftWaterInlet As New ModelConnection(ModelConnection.Sides.Left, 50, 460d, 0, 15)
 
     Public Property Port2 As ModelConnection
         Get
@@ -109,7 +109,7 @@ Public Class FCUModel
         End Set
     End Property
 
-    Dim _LeftWaterOutlet As New ModelConnection(ModelConnection.Sides.Left, 160, 260, 15)
+    Dim _LeftWaterOutlet As New ModelConnection(ModelConnection.Sides.Left, 160, 260, 0, 15)
 
 #End Region
 

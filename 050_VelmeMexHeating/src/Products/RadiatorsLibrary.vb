@@ -210,9 +210,9 @@ Public Class RadiatorsLibrary
         End If
     End Sub
 
-    Public Overrides ReadOnly Property CurrentSchemaVersion As Version
+    Public Overrides ReadOnly Property CurrentSchemaVersion As System.Version
         Get
-            Return New Version(1, 0, 0, 1)
+            Return New System.Version(1, 0, 0, 1)
         End Get
     End Property
 
@@ -223,17 +223,17 @@ Public Class RadiatorsLibrary
 
 #Region " Depends On "
 
-    Private ReadOnly Property CurrentPipeAccessoriesSchemaVersion() As Version
+    Private ReadOnly Property CurrentPipeAccessoriesSchemaVersion() As System.Version
         Get
             Return VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, LibraryType.Global).CurrentSchemaVersion
         End Get
     End Property
 
-    Private Function GetPipeAccessoriesSchemaVersionFromFile() As Version
-        Dim projVersion As New Version(1, 0, 0, 0)
+    Private Function GetPipeAccessoriesSchemaVersionFromFile() As System.Version
+        Dim projVersion As New System.Version(1, 0, 0, 0)
         Dim projStr As String = XMLUtil.ReadXMLElementFromPath(Filename, "/PipeAccessoriesSchemaVersion/")
         If projStr.Trim <> "" Then
-            projVersion = New Version(projStr)
+            projVersion = New System.Version(projStr)
         End If
         Return projVersion
     End Function
@@ -251,7 +251,7 @@ Public Class RadiatorsLibrary
 
     Protected Overrides Function UpdateDependenciesSchema(Optional ByRef errors As String = "") As Boolean
         Dim success As Boolean = True
-        Dim projectVersion As Version = GetPipeAccessoriesSchemaVersionFromFile()
+        Dim projectVersion As System.Version = GetPipeAccessoriesSchemaVersionFromFile()
         ' The file is rewritten only when its stored accessory version is older, and the table
         ' updater receives the old version so it knows which changes to apply.
         If projectVersion < CurrentPipeAccessoriesSchemaVersion Then
@@ -276,7 +276,7 @@ Public Class RadiatorsLibrary
     Private Class RadiatorsLibraryUpdater
         Inherits VelmeMex.Products.ProductsUpdater
 
-        Public Overrides Function UpgradeXmlFile(CurrentSchemaVersion As Version, projectFile As String, Optional ByRef errors As String = "") As Boolean
+        Public Overrides Function UpgradeXmlFile(CurrentSchemaVersion As System.Version, projectFile As String, Optional ByRef errors As String = "") As Boolean
 
             Dim success As Boolean = True
 
@@ -287,9 +287,9 @@ Public Class RadiatorsLibrary
 
                 'Check schema version
                 Dim versionNode As System.Xml.XmlNode = doc.SelectSingleNode(".//SchemaVersion")
-                Dim schemaVersion As New Version(0, 0, 0, 0)
+                Dim schemaVersion As New System.Version(0, 0, 0, 0)
                 If versionNode IsNot Nothing Then
-                    schemaVersion = New Version(versionNode.InnerText)
+                    schemaVersion = New System.Version(versionNode.InnerText)
                 Else
                     versionNode = doc.CreateNode(System.Xml.XmlNodeType.Element, "", "SchemaVersion", "")
                     versionNode.InnerText = schemaVersion.ToString
@@ -298,7 +298,7 @@ Public Class RadiatorsLibrary
 
 
                 '==========================================================================================================
-                If schemaVersion < New Version(1, 0, 0, 1) Then
+                If schemaVersion < New System.Version(1, 0, 0, 1) Then
                     ' And, not AndAlso, so later steps still run after one fails, and any failure
                     ' leaves the result False.
                     success = success And ApplyVersion_1_0_0_1_Changes(doc, errors)
@@ -403,7 +403,7 @@ Public Class RadiatorsLibrary
 
         End Function
 
-        Public Overrides Function UpdateModelTables(fileVersion As Version, tableNodes As System.Xml.XmlNodeList, ByRef errors As String) As Boolean
+        Public Overrides Function UpdateModelTables(fileVersion As System.Version, tableNodes As System.Xml.XmlNodeList, ByRef errors As String) As Boolean
             ' No per-table changes exist for this library yet, so this always reports success.
             Return True
 

@@ -210,12 +210,12 @@ Public Class HeatLossesListDIN4701
             Dim st As New Table(PageNetWidth, {92.0F, 8.0F})
 
             Dim c As New Table.Cell(PrefixText,
-                _Doc.GetStyle("Small"), HorizontalAlignments:=Style.HorizontalAlignments.Right)
+                _Doc.GetStyle("Small"), aHorizontalAlignment:=Style.HorizontalAlignments.Right)
             c.Border = 0
             st.AddCell(c)
             Dim stl As Style = _Doc.GetStyle("Small")
             ' The sum is wrapped in bold markup, so Sum is inserted as markup text.
-            c = New Table.Cell("<b>" & Sum & "</b>", stl, HorizontalAlignments:=Style.HorizontalAlignments.Center, Margin_Left:=0, Margin_Right:=0, Margin_Top:=0)
+            c = New Table.Cell("<b>" & Sum & "</b>", stl, aHorizontalAlignment:=Style.HorizontalAlignments.Center, nPaddingLeft:=0, nPaddingRight:=0, nPaddingTop:=0)
             st.AddCell(c)
             Return st
         End Function

@@ -64,7 +64,7 @@ Public Class HeatLossesListEN12831
     Private Function GetBodyTable(flat As Flat) As Table
         ' There are eleven relative widths, one per column; every row must fill all eleven cells
         ' or later cells shift.
-        Dim table As New Table(PageNetWidth, {40 / 10, 160 / 10, 160 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10})
+        Dim table As New Table(PageNetWidth, New Single() {40 / 10, 160 / 10, 160 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10, 80 / 10})
         Dim totArea = 0.0
         Dim totVolume = 0.0
         Dim totVi = 0.0

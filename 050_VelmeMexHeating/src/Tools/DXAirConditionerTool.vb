@@ -461,7 +461,7 @@ Namespace Tools
 					.ComboBoxStyle = ComboBoxStyle.DropDownList
 					.ComboBoxItems.Clear()
 					' The "-" item comes first and stands for no room.
-					.ComboBoxItems.Add(New XComboItem("-"))
+					.ComboBoxItems.Add(New XComboItem("-", Nothing))
 					.ComboBoxItems.AddRange((From r As Room In ActiveProject.Rooms(Nothing, ActiveProject.Building.ActiveFloor) Select New XComboItem(r.Name, r)))
 				End With
 

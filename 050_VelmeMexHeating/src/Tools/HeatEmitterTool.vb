@@ -702,8 +702,8 @@ Namespace Tools
 				Select Case True
 					Case TypeOf hel Is Radiator
 						Dim rad As Radiator = CType(hel, Radiator)
-						proGrid.AddProperties("Name", "FlatName", "Room", "RoomQN", "ROOM_QN_PERCENT", "PipeRouteName", "GwMode", "G", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "Weight", "Water_lt", "Exponent_n", "Pn", "TemperatureGroupCat", "DTn", "ConnectionSettings.ConnectionOption", "ConnectionSettings.InitialConnectionMode", "TemperatureGroup", "Thita_m", "coefk", "Pc", "REDUCTION_FACTOR_PERCENT", "G_PERCENT", "Qmin", "Qmin60", "KVS", "PD_without_valves", "Sum_Dp_TA", "Dp_total", "Point", "Elevation", "Angle", _
-						                      "LegendVisible", "LegendAngle", "LegendTextHeight", "LegendPoint", "InletAccessories", "OutletAccessories")
+						proGrid.AddProperties({"Name", "FlatName", "Room", "RoomQN", "ROOM_QN_PERCENT", "PipeRouteName", "GwMode", "G", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "Weight", "Water_lt", "Exponent_n", "Pn", "TemperatureGroupCat", "DTn", "ConnectionSettings.ConnectionOption", "ConnectionSettings.InitialConnectionMode", "TemperatureGroup", "Thita_m", "coefk", "Pc", "REDUCTION_FACTOR_PERCENT", "G_PERCENT", "Qmin", "Qmin60", "KVS", "PD_without_valves", "Sum_Dp_TA", "Dp_total", "Point", "Elevation", "Angle", _
+						                      "LegendVisible", "LegendAngle", "LegendTextHeight", "LegendPoint", "InletAccessories", "OutletAccessories"})
 						' G is editable only when the flow is entered by the user.
 						' PropertyGrid_ChangedData re-applies this rule when the mode changes.
 						proGrid.Properties("G").AllowEdit = rad.GwMode = Radiator.Radiator_GwMode.ByUser
@@ -720,7 +720,7 @@ Namespace Tools
 						
 					Case TypeOf hel Is FanCoilUnit
 						Dim fcu As FanCoilUnit = CType(hel, FanCoilUnit)
-						proGrid.AddProperties("Name", "FlatName", "Room", "RoomQN", "ROOM_QN_PERCENT", "Sigma_H",
+						proGrid.AddProperties({"Name", "FlatName", "Room", "RoomQN", "ROOM_QN_PERCENT", "Sigma_H",
 						                      "Gwc_H_FromRoom",
 						                      "RoomQnCT", "ROOM_QnCT_PERCENT", "Sigma_C", "Gwc_C_FromRoom", "RoomQnCS",
 						                      "PipeRouteName",
@@ -740,7 +740,7 @@ Namespace Tools
 						                      "QnCS", "Pc_CSText", "Gwc_C_FromModel", "Dpwc_C", "PD_without_valves",
 						                      "Sum_Dp_TA", "Dp_total", "Point", "Elevation", "Angle", "LegendVisible",
 						                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories",
-						                      "OutletAccessories")
+						                      "OutletAccessories"})
 						proGrid.Properties("G").AllowEdit = fcu.GwDesignMode = FCU_DesignWaterFlowMode.ByUser
 						' Plenum sizes are editable only when their data source is ByUser.
 						' PropertyGrid_ChangedData mirrors this for both plenum boxes.
@@ -800,11 +800,11 @@ Namespace Tools
 						' only the LOWER_* ones.
 						Dim isBollerTank As Boolean = table.DHWBoilerType = CrossDomain.Products.DHWBoilerTable.DHWBoilerTypes.DHWBoiler_Tank
 						If isBollerTank Then
-							proGrid.AddProperties("Name", "Flat", "PipeRouteName", "GwMode", "G", "Dt", "Efficiency", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "m", "Thita_V", "Thita_R", "CW_T", "HW_T", "UPPER_Q", "UPPER_AREA", "UPPER_G", "UPPER_Dp", "UPPER_PORT", "LOWER_Q", "LOWER_AREA", "LOWER_G", "LOWER_Dp", "LOWER_PORT", "Point", "Elevation", "Angle", "LegendVisible",
-							                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories", "OutletAccessories")
+							proGrid.AddProperties({"Name", "Flat", "PipeRouteName", "GwMode", "G", "Dt", "Efficiency", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "m", "Thita_V", "Thita_R", "CW_T", "HW_T", "UPPER_Q", "UPPER_AREA", "UPPER_G", "UPPER_Dp", "UPPER_PORT", "LOWER_Q", "LOWER_AREA", "LOWER_G", "LOWER_Dp", "LOWER_PORT", "Point", "Elevation", "Angle", "LegendVisible",
+							                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories", "OutletAccessories"})
 						Else
-							proGrid.AddProperties("Name", "Flat", "PipeRouteName", "GwMode", "G", "Dt", "Efficiency", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "m", "Thita_V", "Thita_R", "CW_T", "HW_T", "LOWER_Q", "LOWER_AREA", "LOWER_G", "LOWER_Dp", "LOWER_PORT", "Point", "Elevation", "Angle", "LegendVisible",
-							                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories", "OutletAccessories")
+							proGrid.AddProperties({"Name", "Flat", "PipeRouteName", "GwMode", "G", "Dt", "Efficiency", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "m", "Thita_V", "Thita_R", "CW_T", "HW_T", "LOWER_Q", "LOWER_AREA", "LOWER_G", "LOWER_Dp", "LOWER_PORT", "Point", "Elevation", "Angle", "LegendVisible",
+							                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories", "OutletAccessories"})
 						End If
 						
 						proGrid.Properties("G").AllowEdit = dhwb.GwMode = DHWBoiler.DHWBoiler_GwMode.ByUser
@@ -905,13 +905,13 @@ Namespace Tools
 				With proGrid.Properties("Point")
 					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
 					.Category = "Cat_Layout"
-					.AddSubProperties("X", "Y")
+					.AddSubProperties({"X", "Y"})
 				End With
 				
 				With proGrid.Properties("LegendPoint")
 					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
 					.Category = "Cat_LegendBox"
-					.AddSubProperties("X", "Y")
+					.AddSubProperties({"X", "Y"})
 				End With
 				
 				Select Case ActiveProject.HeatingSettings.ObjectLegendEnum
@@ -945,7 +945,7 @@ Namespace Tools
 					End If
 				End With
 			Else
-				proGrid.AddProperties("LegendVisible", "LegendAngle", "LegendTextHeight")
+				proGrid.AddProperties({"LegendVisible", "LegendAngle", "LegendTextHeight"})
 			End If
 		End Sub
 		

@@ -72,8 +72,7 @@ Namespace Cooling.Reports
             Dim fromText As String = SimpleLocalization.L("from", "από")
             MyBase.InitializeHeaderFooterForProjectReport(_doc,
                                                           New VelmeMex.Documents.Image(_RS.LogoForHeader,
-                                                                                     imageAspectRatio:=True,
-                                                                                     horizontalAligment:=Documents.Style.HorizontalAlignments.Center),
+                                                                                     aHorizontalAlignment:=Documents.Style.HorizontalAlignments.Center),
                                                           _RS.Footer,
                                                           _RS.DateToString,
                                                           _project.FullName,

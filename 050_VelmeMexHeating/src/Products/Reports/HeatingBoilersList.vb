@@ -124,8 +124,8 @@ Public Class HeatingBoilersList
 
             .AddCell(_Strings.LocalizedString("IndicativePhoto"), BackColor:=Document.ReportTableHeaderColor)
             ' The image is drawn at half the printable width.
-            .AddCell(New Table.Cell(New Image(Family.ImageBitmap, PageNetWidth * 0.5),
-                                    HorizontalAlignment:=Style.HorizontalAlignments.Center))
+            .AddCell(New Table.Cell(New Documents.Image(Family.ImageBitmap, PageNetWidth * 0.5),
+                                    aHorizontalAlignment:=Style.HorizontalAlignments.Center))
         End With
         Return oTable
     End Function
@@ -139,8 +139,8 @@ Public Class HeatingBoilersList
             .Cell_ActiveBackColor = Document.ReportTableHeaderColor
 
             .AddCell(_Strings.LocalizedString("DimensionDrawing"), BackColor:=Document.ReportTableHeaderColor)
-            .AddCell(New Table.Cell(New Image(Family.DimensionDrawingBitmap, PageNetWidth * 0.5),
-                                    HorizontalAlignment:=Style.HorizontalAlignments.Center))
+            .AddCell(New Table.Cell(New Documents.Image(Family.DimensionDrawingBitmap, PageNetWidth * 0.5),
+                                    aHorizontalAlignment:=Style.HorizontalAlignments.Center))
         End With
         Return oTable
     End Function

@@ -317,11 +317,11 @@ Namespace Tools.FloorHeating
 
         Public Function GetCutCommand() As ArchElementCommand
 
-            Dim c As New ArchElementCommand With {.Description = L($"Cut underfloor circuit {circuit.Name}", $"Κοπή του κυκλώματος {circuit.Name}")}
+            Dim c As New ArchElementCommand(New List(Of UndoableChange), L($"Cut underfloor circuit {circuit.Name}", $"Κοπή του κυκλώματος {circuit.Name}"))
             ' The old circuit and its route are removed, and every piece is added, in one command,
             ' so a single undo restores the original.
             c.Changes.Add(UndoableChange.RemoveFromList(circuit, project.Building.Elements))
-            c.Changes.Add(UndoableChange.RemoveFromList(circuit.PipeRoute, project.PipeRoutes))
+            c.Changes.Add(UndoableChange.RemoveFromList(Of Piping.Elements.PipeRoute)(circuit.PipeRoute, project.PipeRoutes))
 
             With New ElementLabeler(project.Building)
                 For Each poly As Polyline In cutPolylines
@@ -338,7 +338,7 @@ Namespace Tools.FloorHeating
                     Dim newPart = FloorHeatingTool.GetReorderPolylineVertexes(pt0, poly)
                     Dim c2 As New UnderfloorCircuit(name, pr, circuit.FloorHeatingSystem, newPart, circuit.VA, circuit.PipePattern, circuit.Room, circuit.Floor, circuit.Elevation)
                     c.Changes.Add(UndoableChange.AddToList(c2, project.Building.Elements))
-                    c.Changes.Add(UndoableChange.AddToList(pr, project.PipeRoutes))
+                    c.Changes.Add(UndoableChange.AddToList(Of Piping.Elements.PipeRoute)(pr, project.PipeRoutes))
                 Next
             End With
             ' This must come after the command is built, because it clears circuit and
