@@ -18,7 +18,7 @@ Public Module BuildingExtensions
     End Function
 
     Function GetRiserPipesTabulated(building As Building) As String
-        Return GetRiserPipes(building).Tabulate({"Name", "HeightSpan"}, Nothing)
+        Return New TSystem.Text.Table(Of ConnectionPipe)(GetRiserPipes(building), "Name", "HeightSpan").Stringify()
     End Function
 
     Function DebugStringWithHeightSpans(pipes As IEnumerable(Of ConnectionPipe)) As String

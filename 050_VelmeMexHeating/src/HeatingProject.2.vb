@@ -144,7 +144,7 @@ Partial Public Class HeatingProject
 
         HeatingSettings.Project = Me
         CoolingSettings.Project = Me
-        VelmeMex.Piping.PipeSettings.Project = Me
+        PipeSettings.Project = Me
         RadiatorSettings.Project = Me
         Me._Schedules.ToList.ForEach(Sub(s) s.Project = Me)
         Me._LocalShadings.ToList.ForEach(Sub(s) s.Project = Me)
@@ -159,7 +159,7 @@ Partial Public Class HeatingProject
         RiserColumns.ToList.ForEach(Sub(r) r.Project = Me)
         Building.Elements.OfType(Of Elements.IHasProjectReference).ToList.ForEach(Sub(e) e.Project = Me)
         For Each e As Piping.Elements.IPipeConnectableWithAccessories In Building.Elements.GetItems(Function(item) TypeOf item Is Piping.Elements.IPipeConnectableWithAccessories, "", ListSortDirection.Ascending)
-            For Each l In e.ListsWithAccessories
+            For Each l As Piping.Products.ElementAccessories.PipeAccessoryCollection In e.ListsWithAccessories
                 For Each a In l
                     a.Project = Me
                 Next
@@ -208,7 +208,7 @@ Partial Public Class HeatingProject
             e.Project = Me
         Next
         For Each pipeConnectable As Piping.Elements.IPipeConnectableWithAccessories In Building.Elements.GetItems(Function(item) TypeOf item Is Piping.Elements.IPipeConnectableWithAccessories, "", ListSortDirection.Ascending)
-            For Each l In pipeConnectable.ListsWithAccessories
+            For Each l As Piping.Products.ElementAccessories.PipeAccessoryCollection In pipeConnectable.ListsWithAccessories
                 For Each a In l
                     a.Project = Me
                 Next

@@ -558,7 +558,7 @@ Public Class UserSurface
 	Private _UUnit As Integer = 1301
 
 	Public Function ToSurface() As Architectural.Elements.Surface
-		Dim sur As New Architectural.Elements.Surface(Architectural.AddedBy.User) With {.Label = Code}
+		Dim sur As New Architectural.Elements.Surface(Architectural.Elements.AddedBy.User) With {.Label = Code}
 
 		' This is one surface's L × H, without NoOfSurfaces and without openings taken out.
 		sur.UserSpecifiedArea = CDec(Me.Length * Me.Height)

@@ -376,7 +376,7 @@ Namespace Cooling
         ''' </summary>
         Public Function CalculateHeatGainFromGlassesSolar(room As Room, month As Integer) As HourlyComponent
             Dim globe = From g In room.Surfaces
-                        Where g.IsOpening AndAlso (TypeOf g.Element Is Window Or g.AddedBy = Architectural.AddedBy.Razor)
+                        Where g.IsOpening AndAlso (TypeOf g.Element Is Window Or g.AddedBy = Architectural.Elements.AddedBy.Razor)
                         Select AshraeLegacyFunctions.FindHeatGainSolarFromSurface(month, room, g)
             Return New HourlyComponent(Nothing, room, month, Component.Key.HG_GLASS_SOLAR, globe, 1.0)
         End Function
@@ -385,7 +385,7 @@ Namespace Cooling
         ''' </summary>
         Public Function CalculateHeatGainFromGlassesConvective(room As Room, month As Integer) As HourlyComponent
             Dim globe = From g In room.Surfaces
-                        Where g.IsOpening AndAlso (TypeOf g.Element Is Window Or g.AddedBy = Architectural.AddedBy.Razor)
+                        Where g.IsOpening AndAlso (TypeOf g.Element Is Window Or g.AddedBy = Architectural.Elements.AddedBy.Razor)
                         Select GetHeatGainConvectiveFromSurface(room, month, g)
             Return New HourlyComponent(Nothing, room, month, Component.Key.HG_GLASS_CONVECTIVE, globe, 1.0)
         End Function

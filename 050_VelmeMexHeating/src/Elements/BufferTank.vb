@@ -239,7 +239,7 @@ Public Class BufferTank
         Get
             Select Case Me.Project.HeatingSettings.ObjectLegendEnum
                 Case CentralHeating.ProjectShowObjectsLegend.ToAllObjects
-                    Return Convert.ToDouble(Me.Project.HeatingSettings.LegendTextHeight)
+                    Return System.Convert.ToDouble(Me.Project.HeatingSettings.LegendTextHeight)
             End Select
             Return Me.LegendTextHeight
         End Get

@@ -334,7 +334,7 @@ Namespace Elements
             End Get
         End Property
         Private Function GetElementBoundingBox() As VelmeMex.Geometry.Box
-            Dim r As New Rectangle(Me.LengthU, Me.DepthU, Me.Point, Me.Angle)
+            Dim r As New Geometry.Rectangle(Me.LengthU, Me.DepthU, Me.Point, Me.Angle)
             Return New VelmeMex.Geometry.Box(r.ToPolyline)
         End Function
 
@@ -345,7 +345,7 @@ Namespace Elements
             Dim unitLength As Double = ConvertDimensionsToLength(Model.IU_Length, Me.Building.LengthUnit)
             Dim unitDepth As Double = ConvertDimensionsToLength(Model.IU_Depth, Me.Building.LengthUnit)
 
-            Dim r As New Rectangle(unitLength, unitDepth, Me.IndoorPoint, Me.IndoorAngle)
+            Dim r As New Geometry.Rectangle(unitLength, unitDepth, Me.IndoorPoint, Me.IndoorAngle)
             Return New VelmeMex.Geometry.Box(r.ToPolyline)
         End Function
 
@@ -488,7 +488,7 @@ Namespace Elements
                 ' this element's own. Every other setting falls through to IndoorLegendTextHeight.
                 Select Case Me.Project.HeatingSettings.ObjectLegendEnum
                     Case CentralHeating.ProjectShowObjectsLegend.ToAllObjects
-                        Return Convert.ToDouble(Me.Project.HeatingSettings.LegendTextHeight)
+                        Return System.Convert.ToDouble(Me.Project.HeatingSettings.LegendTextHeight)
                 End Select
                 Return Me.IndoorLegendTextHeight
             End Get

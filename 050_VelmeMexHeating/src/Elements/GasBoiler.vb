@@ -219,7 +219,7 @@ Namespace Elements
             Get
                 ' Model must be set here; a Nothing Model throws before the Nothing check below is
                 ' reached.
-                Dim aPort As ConnectionPort = Model.ConnectionPortHeatingWaterInlet.GetNewTransformed(Me(False))
+                Dim aPort As ConnectionPort = Model.ConnectionPortHeatingWaterInlet.GetNewTransformed(Me.ElementMatrix(False))
 
                 If aPort Is Nothing Then
                     Return Nothing
@@ -232,7 +232,7 @@ Namespace Elements
 
         Protected Overrides ReadOnly Property ConnectionPortOutletOnModel() As ConnectionPort
             Get
-                Dim aPort As ConnectionPort = Model.ConnectionPortHeatingWaterOutlet.GetNewTransformed(Me(False))
+                Dim aPort As ConnectionPort = Model.ConnectionPortHeatingWaterOutlet.GetNewTransformed(Me.ElementMatrix(False))
 
                 If aPort Is Nothing Then
                     Return Nothing

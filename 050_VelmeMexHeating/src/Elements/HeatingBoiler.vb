@@ -181,7 +181,7 @@ Namespace Elements
         Protected Overrides ReadOnly Property ConnectionPortInletOnModel As Piping.Products.ConnectionPort
             Get
                 ' Create model inlet connection port transformed on the boiler
-                Dim ModelInletPort As Piping.Products.ConnectionPort = Model(Nothing).GetNewTransformed(Me(False))
+                Dim ModelInletPort As Piping.Products.ConnectionPort = Model.ConnectionPortWaterInlet(Nothing)?.GetNewTransformed(Me.ElementMatrix(False))
 
                 ' A model without an inlet port leaves the boiler without one.
                 If ModelInletPort Is Nothing Then Return Nothing
@@ -201,7 +201,7 @@ Namespace Elements
             Get
                 ' The null-conditional call turns a missing outlet port into Nothing instead of an
                 ' exception.
-                Dim ModelOutletPort As Piping.Products.ConnectionPort = Model.ConnectionPortWaterOutlet(Nothing)?.GetNewTransformed(Me(False))
+                Dim ModelOutletPort As Piping.Products.ConnectionPort = Model.ConnectionPortWaterOutlet(Nothing)?.GetNewTransformed(Me.ElementMatrix(False))
 
                 If ModelOutletPort Is Nothing Then Return Nothing
 

@@ -352,7 +352,7 @@ Namespace Libraries
                 _SystemType.Value = CInt(value)
             End Set
         End Property
-        Public ReadOnly Property SystemTypeImage As Image
+        Public ReadOnly Property SystemTypeImage As System.Drawing.Image
             Get
                 ' Only Greek has its own drawings. Every other language, including unlisted ones,
                 ' gets the English images.

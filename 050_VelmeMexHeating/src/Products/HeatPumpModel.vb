@@ -808,13 +808,13 @@ Public Class HeatPumpModel
         Dim capacityPointsForCurveType = GetPoints(curveType)
         ' The values are distinct, ascending and materialised as a list, so re-enumerating does
         ' not re-run the query.
-        Dim tas As IEnumerable(Of Integer) = capacityPointsForCurveType.Select(Function(p) Convert.ToInt32(Math.Floor(p.Ta))).Distinct()
+        Dim tas As IEnumerable(Of Integer) = capacityPointsForCurveType.Select(Function(p) System.Convert.ToInt32(Math.Floor(p.Ta))).Distinct()
         Return tas.OrderBy(Function(t) t).ToList()
     End Function
 
     Public Function GetCapacityPointsWaterDistinctValues(ByVal curveType As CurveType) As IEnumerable(Of Integer)
         Dim capacityPointsForCurveType = GetPoints(curveType)
-        Dim tws As IEnumerable(Of Integer) = capacityPointsForCurveType.Select(Function(p) Convert.ToInt32(Math.Floor(p.Tw))).Distinct()
+        Dim tws As IEnumerable(Of Integer) = capacityPointsForCurveType.Select(Function(p) System.Convert.ToInt32(Math.Floor(p.Tw))).Distinct()
         Return tws.OrderBy(Function(t) t).ToList()
     End Function
 

@@ -26,7 +26,7 @@ Namespace Reports
         ''' section.
         ''' </summary>
         Private _strings As New Localization.LocalizedStrings(String.Format("Common\rpt{0}_{1}", TypeName(Me), Application.Current.Language))
-        Private _doc As Document
+        Private _doc As Documents.Document
         Private _RS As VelmeMex.Reports.Settings
         Private _project As HeatingProject
 

@@ -84,7 +84,7 @@ Public Class DXAirConditionerSketcher
                 ' InvalidCastException here.
                 Dim indoorUnitModel As Products.DXAirConditionerSplitSystemModel = dxAC.ProductModel
                 Dim tempList = indoorUnitModel.GetInDoorUnit2DFigures(document, selected, sketchType)
-                tempList.ForEach(Sub(f) f.Transformby(dxAC(True)))
+                tempList.ForEach(Sub(f) f.Transformby(dxAC.ElementMatrix(True)))
                 sketch.Figures.AddRange(tempList)
             End With
         End If
@@ -287,7 +287,7 @@ Public Class DXAirConditionerSketcher
                 Dim tempList = indoorUnitModel.GetInDoorUnit3DFiguresPlusPorts(document, penColor, 801, building.ViewSettings.ViewType3D, building.ViewSettings.CylinderResolution, lAssemblyView)
                 ' The indoor unit is transformed separately and after the element matrix, so it is
                 ' not moved twice.
-                tempList.ForEach(Sub(f) f.Transformby(dxAC(False)))
+                tempList.ForEach(Sub(f) f.Transformby(dxAC.ElementMatrix(False)))
                 sketch.Figures.AddRange(tempList)
             End With
         End If

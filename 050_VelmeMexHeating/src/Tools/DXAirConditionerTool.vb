@@ -36,7 +36,7 @@ Namespace Tools
 		Private ActiveProject As HeatingProject
 		Private MyBuilding As Architectural.Elements.Building
 		Private _StatusLabel As System.Windows.Forms.Label
-		Private _Tooltip As Tooltip
+		Private _Tooltip As Architectural.UI.Tooltip
 		Private _MouseCursor As CursorType = CursorType.Normal
 		Private _ExtraTools As HeatingExtraTools
 		Private _ContextMenu As ContextMenuStrip
@@ -354,7 +354,7 @@ Namespace Tools
 			' The property list is chosen by the tool's Type, not by the type of the selected
 			' element. Only a split system gets the Indoor properties, and only split systems and
 			' outdoor units get the efficiency and consumption rows.
-			proGrid.Initialize()
+			proGrid.Initialize(New String() {})
 			If Selection.Count = 1 Then
 				' A single selection must be a DXAirConditioner, or the cast throws.
 				Dim obj As DXAirConditioner = CType(Selection(0), DXAirConditioner)
@@ -751,7 +751,7 @@ Namespace Tools
 			Return figures
 		End Function
 
-		Public Shared Function GetMoveChanges(FromPoint As aPoint, ToPoint As aPoint, project As HeatingProject, Element As DXAirConditioner, offset As Double, tooltip As Tooltip) As List(Of UndoableChange)
+		Public Shared Function GetMoveChanges(FromPoint As aPoint, ToPoint As aPoint, project As HeatingProject, Element As DXAirConditioner, offset As Double, tooltip As Architectural.UI.Tooltip) As List(Of UndoableChange)
 			Dim changes As New List(Of UndoableChange)
 			Dim ErrorStatus As String = ""
 

@@ -428,7 +428,7 @@ Public Class FloorHeatingTool
         If TypeOf Selection(0) Is Elements.UnderfloorCircuit Then
             Dim Element As Elements.UnderfloorCircuit = CType(Selection(0), Elements.UnderfloorCircuit)
 
-            proGrid.Initialize()
+            proGrid.Initialize(New String() {})
 
             If Selection.Count = 1 Then
                 proGrid.AddProperties({"Name"}, True, False)

@@ -696,7 +696,7 @@ Namespace Tools
 		''' the CType throws.
 		''' </summary>
 		Public Sub InitializePropertyGrid(proGrid As WindowsForms.XPropertyGrid, Selection As List(Of Architectural.Elements.Element)) Implements ITool.InitializePropertyGrid
-			proGrid.Initialize()
+			proGrid.Initialize(New String() {})
 			If Selection.Count = 1 Then
 				Dim hel As HeatEmitter = CType(Selection(0), HeatEmitter)
 				Select Case True

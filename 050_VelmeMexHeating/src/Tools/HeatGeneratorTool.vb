@@ -384,7 +384,7 @@ Namespace Tools
         Public Sub InitializePropertyGrid(proGrid As WindowsForms.XPropertyGrid, Selection As List(Of Architectural.Elements.Element)) Implements Architectural.Tools.ITool.InitializePropertyGrid
             Dim pg As PropertiesGrid.PropData
 
-            proGrid.Initialize()
+            proGrid.Initialize(New String() {})
             If Selection.Count = 1 Then
                 Dim hg As Elements.HeatGenerator = DirectCast(Selection(0), Elements.HeatGenerator)
 

@@ -598,7 +598,7 @@ Public Class HeatRecoveryVentilatorTool
                                           project As HeatingProject,
                                           element As AirDiffuser,
                                           offset As Double,
-                                          tooltip As Tooltip) As List(Of UndoableChange)
+                                          tooltip As Architectural.UI.Tooltip) As List(Of UndoableChange)
 
         Dim changes As New List(Of UndoableChange)
         Dim desc = $"{element.Name} Moved"

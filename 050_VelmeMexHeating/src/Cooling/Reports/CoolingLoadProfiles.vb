@@ -145,7 +145,7 @@ Public Class CoolingLoadProfiles
             .Cell_ActiveBackColor = Drawing.Color.Empty
             ' Each month fills two rows: hours 1 to 12 on the AM row and hours 13 to 24 on the PM
             ' row.
-            For Each data In sheetData
+            For Each data As HourlyComponentTableRow In sheetData
                 .AddCells({Localization.Base.GetMonthName21(data.Month, VelmeMex.Applications.Application.Current.Language), "AM", $"{data.H01}", $"{data.H02}", $"{data.H03}", $"{data.H04}", $"{data.H05}", $"{data.H06}", $"{data.H07}", $"{data.H08}", $"{data.H09}", $"{data.H10}", $"{data.H11}", $"{data.H12}"})
                 ' Cell 0 holds the month and cell 1 holds AM/PM, so the value for hour h sits in
                 ' cell h + 1; for example, hour 1 is cell 2.

@@ -56,7 +56,7 @@ Public Class PeopleHeatGainsAndCoolingLoads
 
         Dim slPage As String = Applications.SimpleLocalization.L("Page", "Σελίδα")
         Dim slFrom As String = Applications.SimpleLocalization.L("from", "από")
-        MyBase.InitializeHeaderFooterForProjectReport(_doc, New Image(_RS.LogoForHeader), _RS.Footer, _RS.DateToString, _project.FullName, slPage, slFrom)
+        MyBase.InitializeHeaderFooterForProjectReport(_doc, New Documents.Image(_RS.LogoForHeader), _RS.Footer, _RS.DateToString, _project.FullName, slPage, slFrom)
 
     End Sub
 

@@ -185,9 +185,9 @@ Namespace Products.Reports
                 .KeepTogether = True
                 .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .Cell_ActiveBackColor = Document.ReportTableHeaderColor
+                .Cell_ActiveBackColor = Documents.Document.ReportTableHeaderColor
                 '
-                .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Document.ReportTableHeaderColor)
+                .AddCell(_Strings.LocalizedString("DimensionDrawing"), Nothing, Documents.Document.ReportTableHeaderColor)
                 ' The drawing uses the same half-width scaling as the photo so both images match
                 ' in size.
                 .AddCell(New VelmeMex.Documents.Table.Cell(New Documents.Image(family.DimensionDrawingBitmap, MyBase.PageNetWidth * 0.5, True, Style.HorizontalAlignments.Left), Color.Empty, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle))
@@ -206,7 +206,7 @@ Namespace Products.Reports
                 .KeepTogether = True
                 .Cell_ActiveStyle = _Doc.GetStyle("Small")
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .Cell_ActiveBackColor = Document.ReportTableHeaderColor
+                .Cell_ActiveBackColor = Documents.Document.ReportTableHeaderColor
                 'Header rows
                 .AddCell(_Strings.LocalizedString("No"), Nothing, Color.Empty, , , 1, 3)
                 .AddCell(_Strings.LocalizedString("Model"), Nothing, Color.Empty, , , 1, 3)

@@ -1,0 +1,166 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Electrical.Elements
+Imports VelmeMex.Electrical.Libraries
+Imports VelmeMex.Licensing
+
+Namespace Tests
+
+    ''' <summary>
+    ''' The application the electrical tests run in: ElectricalDesign's Id, schema and template path,
+    ''' set up behind the licence check with License.InitMock as the test beds do.
+    ''' </summary>
+    Friend Class ElectricalTestApplication
+        Inherits VelmeMex.Applications.Application
+
+        Public Sub New()
+            MyBase.New(VelmeMex.Applications.MainForms.AppType.ElectricalDesign, "ElectricalDesign", "ElectricalDesign")
+        End Sub
+
+        ''' <summary>
+        ''' Sets the application going once, with the cable library and the new-project template the
+        ''' program reads beside it; each is made by the program's own classes when missing.
+        ''' </summary>
+        Public Shared Sub EnsureCurrent()
+            Dim app As VelmeMex.Applications.Application = Nothing
+            Try
+                app = Current
+            Catch ex As VelmeMex.Applications.ApplicationNotInitializedException
+            End Try
+            If Not TypeOf app Is ElectricalTestApplication Then
+                License.InitMock("English", "ElectricalDesign", "Pro")
+                SetInstance(New ElectricalTestApplication())
+                Current.Initialize()
+            End If
+            Dim cablesFile = Current.Folders.StartupPath("libraries", "cables.lib")
+            If Not IO.File.Exists(cablesFile) Then WriteCableLibrary(cablesFile)
+        End Sub
+
+        ''' <summary>The new-project template, written when missing.</summary>
+        Public Shared Function EnsureTemplate() As String
+            If Not IO.File.Exists(Current.ProjectTemplateFile) Then WriteTemplate(Current.ProjectTemplateFile)
+            Return Current.ProjectTemplateFile
+        End Function
+
+        ''' <summary>
+        ''' The cable library in its plainest form: one rated voltage holding the types the
+        ''' groupings ask for by ID, each with a cable of every size the IEC 60502 table of the code
+        ''' lists (ampacity, resistance and reactance come from the code's tables by size).
+        ''' </summary>
+        Public Shared Sub WriteCableLibrary(fileName As String)
+            Dim lib1 As New Cables()
+            Dim rv As New CableRatedVoltage With {.Caption = "0.6/1 kV", .V1 = 0.6, .V2 = 1}
+            lib1.CableRatedVoltages.Add(rv)
+            Dim sizes = Elements.GroupingBase.GetElectricalCharacteristics_Table_IEC60502
+            Dim id As Integer = 0
+            For Each t In {New With {.ID = CableTypeIndex.NYA, .Poles = {1}},
+                           New With {.ID = CableTypeIndex.NYM, .Poles = {2, 3, 4, 5}},
+                           New With {.ID = CableTypeIndex.NYY, .Poles = {1, 2, 3, 4, 5}},
+                           New With {.ID = CableTypeIndex.N2XSY, .Poles = {1}}}
+                Dim ct As New CableType With {.ID = t.ID, .Designation = t.ID.ToString, .NameEnglish = t.ID.ToString}
+                rv.CableTypes.Add(ct)
+                For Each poles In t.Poles
+                    For i = 0 To UBound(sizes, 2)
+                        id += 1
+                        Dim form = String.Format("{0} {1}x{2}", t.ID, poles, sizes(0, i))
+                        ct.Cables(poles).Add(New Libraries.Cable With {.ID = id, .Poles = poles, .mm2 = sizes(0, i), .Form = form, .ElotForm = form,
+                                                                     .Resistance = sizes(1, i), .Reactance = sizes(2, i)})
+                    Next
+                Next
+            Next
+            lib1.SaveAs(fileName)
+        End Sub
+
+        ''' <summary>
+        ''' The new-project template: an empty project with one low-voltage distribution board under
+        ''' the supply node, saved by the program's serializer.
+        ''' </summary>
+        Public Shared Sub WriteTemplate(fileName As String)
+            Dim project As New ElectricalProject()
+            project.Name = "New project"
+            project.PPCNode.SubNodes.Add(New Pinakas(project.ElectricalSettings, "Supply cable", Nothing, "Main distribution board", NodeTypeID.LowVoltage) With {.ShortName = "DB1"})
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(fileName))
+            VelmeMex.Serialization.XMLSerializer.SerializeToXml(fileName, project)
+        End Sub
+
+        Public Overrides ReadOnly Property ProductUrl As String = ""
+        Public Overrides ReadOnly Property MyDocumentsProjectsSubfolder As String = "ElectricalTests"
+        Public Overrides ReadOnly Property ProjectSchemaVersion As System.Version = New System.Version("1.0.1.5")
+        Public Overrides ReadOnly Property ProjectTemplateFile As String
+            Get
+                Return Folders.StartupPath("templates", "newproject_English.elecproj")
+            End Get
+        End Property
+        Public Overrides ReadOnly Property Icon As String = ""
+        Public Overrides ReadOnly Property FileExtensions As List(Of String) = New List(Of String) From {".elecproj"}
+        Public Overrides Function GetAppSpecificTypeNameReplacements() As Dictionary(Of String, String)
+            Return New Dictionary(Of String, String)
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The electrical jobs: a new project with a standard, saving and opening it back, a circuit's
+    ''' cable sized with its voltage drop, a protective device's tripping time read from its curve.
+    ''' </summary>
+    <TestClass()> Public Class ElectricalJobs
+
+        <TestInitialize()> Public Sub Init()
+            ElectricalTestApplication.EnsureCurrent()
+        End Sub
+
+        <TestMethod()> Public Sub NewProjectTakesTheChosenStandard()
+            Dim project As New ElectricalProject("Job E2", ElectricalStandard.IEC60364, ElectricalTestApplication.EnsureTemplate())
+            Assert.AreEqual(ElectricalStandard.IEC60364, project.ElectricalSettings.Standard)
+            Assert.AreEqual("Job E2", project.Name)
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Assert.AreEqual(ElectricalStandard.IEC60364, board.IncomerCircuit.Cable.Grouping.Standard)
+        End Sub
+
+        <TestMethod()> Public Sub SavedProjectOpensBack()
+            Dim project As New ElectricalProject("Job E4", ElectricalStandard.IEC60364, ElectricalTestApplication.EnsureTemplate())
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+            VelmeMex.Serialization.XMLSerializer.SerializeToXml(file, project)
+            Dim result As VelmeMex.Projects.Project.OpenProjectResult
+            Dim opened As New ElectricalProject(file, result)
+            opened.Unlock()
+            IO.File.Delete(file)
+            Assert.AreEqual(VelmeMex.Projects.Project.OpenProjectResult.OK, result)
+            Assert.AreEqual("Job E4", opened.Name)
+            Assert.AreEqual(project.PPCNode.GetSubPinakesRecursive().Count, opened.PPCNode.GetSubPinakesRecursive().Count)
+            Assert.AreEqual(project.PPCNode.GetSubPinakesRecursive()(0).ShortName, opened.PPCNode.GetSubPinakesRecursive()(0).ShortName)
+        End Sub
+
+        <TestMethod()> Public Sub CircuitCableSizedWithVoltageDropIEC60364()
+            Dim project As New ElectricalProject("Job E25", ElectricalStandard.IEC60364, ElectricalTestApplication.EnsureTemplate())
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Load.kW = 3
+            circuit.Cable.Length = 30
+            circuit.Cable.CalculateCable(False)
+            Dim cable = circuit.Cable
+            Assert.IsNotNull(cable.libCable, "no cable found")
+            Assert.AreEqual(ElectricalStandard.IEC60364, cable.Grouping.Standard)
+            Assert.IsTrue(cable.Iz >= cable.Ib, $"Iz {cable.Iz} < Ib {cable.Ib}")
+            Assert.IsTrue(cable.DU > 0 AndAlso cable.DU <= cable.DUmax, $"ΔU {cable.DU}")
+        End Sub
+
+        <TestMethod()> Public Sub TrippingTimeReadFromTheCurve()
+            ' A B-curve device rated 16 A: its band ends at the instantaneous trip of 5×In (80 A).
+            Dim group As New CharacteristicsGroup With {.DeviceType = CharacteristicsGroup.DeviceTypes.MCB_Curve_B}
+            Dim device As New CharacteristicDevice With {.In = 16}
+            group.Devices.Add(device)
+            device.TrippingCurve.LowerCurve.Add(New VelmeMex.Geometry.Point(16, 100))
+            device.TrippingCurve.LowerCurve.Add(New VelmeMex.Geometry.Point(80, 0.01))
+            device.TrippingCurve.UpperCurve.Add(New VelmeMex.Geometry.Point(16, 1000))
+            device.TrippingCurve.UpperCurve.Add(New VelmeMex.Geometry.Point(80, 0.1))
+            device.Settings = New ProtectiveDeviceSettings()
+            Dim t = device.TrippingTime(48)
+            ' Half way along the band: the lower and upper limits at 48 A.
+            Assert.AreEqual((100 + 0.01) / 2, t.A, 0.001)
+            Assert.AreEqual((1000 + 0.1) / 2, t.B, 0.001)
+            Assert.AreEqual(-1.0, device.TrippingTime(10).A)
+        End Sub
+
+    End Class
+
+End Namespace
