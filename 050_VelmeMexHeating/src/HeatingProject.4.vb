@@ -226,7 +226,7 @@ Partial Public Class HeatingProject
     ''' default. That library must hold at least one table.
     ''' </summary>
     Private Sub EnsureAtLeastOneDefaultTableForEachProductCategory()
-        For Each category As Categories In VelmeMex.Products.Manager.Instance.ProductCategories
+        For Each category As VelmeMex.Products.Categories In VelmeMex.Products.Manager.Instance.ProductCategories
             If category <> VelmeMex.Products.Categories.Other Then
                 ' GetProductTables must return a list, since the cast and the Add below depend
                 ' on it.

@@ -242,7 +242,7 @@ Partial Public Class HeatingProject
 
     Public Function GetCoolingCalculationErrors() As String Implements IProjectWithBuildingCalculations.GetCoolingCalculationErrors
         ' Check and warn that nearest prototypes have not been set, for all used construction types that require it
-        Dim concernedConstructionTypes = Rooms.SelectMany(Function(r) r.Surfaces).Where(Function(s) s.CoolingType = VelmeMex.Architectural.Elements.SurfaceCoolingType.Walls).Select(Function(s) s.ConstructionType).Where(Function(s) s IsNot Nothing).Where(Function(ct) ct.MustHaveNearestPrototype AndAlso Not ct.NearestPrototypeHasBeenSet).Distinct().ToList()
+        Dim concernedConstructionTypes = Rooms.SelectMany(Function(r) r.Surfaces).Where(Function(s) s.CoolingType = VelmeMex.Architectural.Elements.SurfaceCoolingType.ExteriorWall).Select(Function(s) s.ConstructionType).Where(Function(s) s IsNot Nothing).Where(Function(ct) ct.MustHaveNearestPrototype AndAlso Not ct.NearestPrototypeHasBeenSet).Distinct().ToList()
         ' Nothing means there is no error to report.
         If Not concernedConstructionTypes.Any() Then Return Nothing
 

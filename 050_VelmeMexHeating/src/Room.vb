@@ -140,7 +140,7 @@ Public Class Room
         Get
             ' Excludes surfaces that touch the floor and every horizontal surface, so ceilings
             ' and roofs are left out as well as floors.
-            Return Aggregate s In Me.ArchRoom.Surfaces Where Not s.ContactType = Architectural.Elements.SurfaceContactType.WithFloor AndAlso Not s.TiltType = Architectural.Elements.SurfaceTiltType.Horizontal Into Sum(s.Area)
+            Return Aggregate s In Me.ArchRoom.Surfaces Where Not s.ContactType = Architectural.Elements.SurfaceContactType.ToGround AndAlso Not s.TiltType = Architectural.Elements.SurfaceTiltType.Horizontal Into Sum(s.Area)
         End Get
     End Property
     Private _Envelope_exFBSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "ΣAi", "N2", Decimal.MinValue, Decimal.MaxValue, 1, "", "", False, "Cat_BasicData", SchemaInfo.PropType.Computed, False, "")
@@ -1197,7 +1197,7 @@ Public Class Room
             ' When the room's flat is not in Project.Flats, flatSystem is Nothing and the
             ' comparison yields Nothing. If treats that as False, so outdoor-air loads are
             ' included.
-            If (flatSystem = CInt(CoolingSettings.ZoneSystem.CircularFan)) Then
+            If (flatSystem = CInt(CoolingSettings.ZoneSystem.Split_Units)) Then
                 Return Me.RSH + Me.RLH
             Else
                 Return Me.RSH + Me.RLH + Me.OASH + Me.OALH
@@ -1213,7 +1213,7 @@ Public Class Room
             Dim flatSystem = f?.SystemNo
             ' For the CircularFan zone system only the room load counts; any other system, or
             ' a room with no flat, adds the outdoor-air load.
-            If (flatSystem = CInt(CoolingSettings.ZoneSystem.CircularFan)) Then
+            If (flatSystem = CInt(CoolingSettings.ZoneSystem.Split_Units)) Then
                 Return Me.RSH
             Else
                 Return Me.RSH + Me.OASH

@@ -281,7 +281,7 @@ Public Class UserSurface
 			' is not cut from another one.
 			If IsHorizontal Then
 				Return Orientations.HOR
-			ElseIf Me.Contact <> SurfaceContactType.EXTERIOR Then
+			ElseIf Me.Contact <> SurfaceContactType.ToExterior Then
 				Return Orientations.None
 			ElseIf Not Me.SubtractedFrom Is Nothing Then
 				Return SubtractedFrom.Orientation
@@ -301,7 +301,7 @@ Public Class UserSurface
 	Public Property PerimeterText As String
 		Get
 			'μόνο για την περίμετρο της πλάκας εδάφους
-			If Me.IsHorizontal AndAlso Me.Contact = SurfaceContactType.GROUND_CONTACT Then	'πχ. 11.3, 11.45 κλπ.
+			If Me.IsHorizontal AndAlso Me.Contact = SurfaceContactType.ToGround Then	'πχ. 11.3, 11.45 κλπ.
 				' The setter accepts a value for any surface, but it is shown only for
 				' ground-contact slabs.
 				Return Me.Perimeter.ToString(_Perimeter.SchemaInfo.Format)
@@ -330,7 +330,7 @@ Public Class UserSurface
 	Public Property DepthZText As String
 		Get
 			'μόνο για z της πλάκας εδάφους
-			If Me.Contact = SurfaceContactType.GROUND_CONTACT Then	'πχ. 11.3, 11.45 κλπ.
+			If Me.Contact = SurfaceContactType.ToGround Then	'πχ. 11.3, 11.45 κλπ.
 				' Unlike the perimeter, this is shown for any ground-contact surface,
 				' horizontal or not.
 				Return Me._DepthZ.Value.ToString(_DepthZ.SchemaInfo.Format)

@@ -14,7 +14,8 @@ Namespace Libraries
             Me.Filename = System.IO.Path.Combine(LibraryFolder(Me.Type), f)
 
             _CharacteristicsGroups.Clear()
-            Open(Me)
+            ' Without its file the library starts empty.
+            If System.IO.File.Exists(Me.Filename) Then Open(Me)
 
             For Each g In Me.Groups
                 For Each d In g.Devices

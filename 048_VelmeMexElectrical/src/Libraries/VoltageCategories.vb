@@ -22,7 +22,8 @@ Public Class VoltageCategories
 
         Me._VoltageCategories.Clear()
 
-        Call Open(Me)
+        ' Without its file the library starts from the built-in low and medium voltage categories.
+        If File.Exists(Me.Filename) Then Call Open(Me) Else CreateLibrary()
     End Sub
 
     Public ReadOnly Property VoltageCategories As ExtendedList(Of CategoryMultilingual)
@@ -76,6 +77,8 @@ Public Class VoltageCategories
         Dim c As New CategoryMultilingual
         With c
             .ID = 1
+            ' The GUID material categories take as their default voltage category.
+            .guid = New Guid("a7d77c76-caf6-47aa-873a-6fa66356eeaf")
             .Name = "Low voltage"
             .Name_English = "Low voltage"
         End With

@@ -33,6 +33,57 @@ Namespace Tests
             End If
             Dim cablesFile = Current.Folders.StartupPath("libraries", "cables.lib")
             If Not IO.File.Exists(cablesFile) Then WriteCableLibrary(cablesFile)
+            Dim voltagesFile = Current.Folders.StartupPath("libraries", "voltage_categories.lib")
+            If Not IO.File.Exists(voltagesFile) Then VoltageCategories.SharedLib.SaveAs(voltagesFile)
+            Dim characteristicsFile = Current.Folders.StartupPath("libraries", "characteristics.lib")
+            If Not IO.File.Exists(characteristicsFile) Then WriteCharacteristics(characteristicsFile)
+            Dim materialsFile = Current.Folders.StartupPath("libraries", "switchgear_materials.lib")
+            If Not IO.File.Exists(materialsFile) Then WriteSwitchgearMaterials(materialsFile)
+        End Sub
+
+        ''' <summary>
+        ''' The characteristics library in its plainest form: one curve-B MCB group with a device for
+        ''' each breaker rating the board sizing of the code lists, added to the shared library.
+        ''' </summary>
+        Public Shared Sub WriteCharacteristics(fileName As String)
+            Dim lib1 = Characteristics.SharedLib
+            Dim group As New CharacteristicsGroup With {.DeviceType = CharacteristicsGroup.DeviceTypes.MCB_Curve_B, .NameEnglish = "MCB curve B", .VoltageCategory = VoltageCategories.SharedLib.LowVoltage}
+            For Each rating In {10, 13, 16, 20, 25, 32, 40, 50, 63, 80, 100, 125}
+                group.Devices.Add(New CharacteristicDevice With {.In = rating, .Settings = New ProtectiveDeviceSettings()})
+            Next
+            lib1.Groups.Add(group)
+            lib1.SaveAs(fileName)
+        End Sub
+
+        ''' <summary>
+        ''' The switchgear catalogue in its plainest form: one low-voltage category holding the default
+        ''' materials a new board's incomer and feeders take (found by the GUIDs GetDefaultMaterial
+        ''' names) and the low-voltage dummy.
+        ''' </summary>
+        Public Shared Sub WriteSwitchgearMaterials(fileName As String)
+            Dim lib1 As New SwitchgearMaterials(VelmeMex.Libraries.LibraryType.User)
+            lib1.MaterialCategories.Clear()
+            Dim category As New MaterialCategory With {.ID = 1, .NameEnglish = "Low voltage switchgear", .VoltageCategory = VoltageCategories.SharedLib.LowVoltage}
+            Dim subCategory As New MaterialSubCategory With {.NameEnglish = "Default materials"}
+            category.SubCategories.Add(subCategory)
+            lib1.MaterialCategories.Add(category)
+            Dim id As Integer = 0
+            For Each m In {New With {.Guid = "73deb2c4-cbd5-4d9b-9b05-bb1138a3b1c2", .Code = "MCB B 1P", .Field = Material.ApplicationsField.OverCurrentProtection, .Poles = 1, .Dummy = False},
+                           New With {.Guid = "a22b39e3-76f0-443d-9c52-62a97c353402", .Code = "3 x MCB B 1P", .Field = Material.ApplicationsField.OverCurrentProtection, .Poles = 3, .Dummy = False},
+                           New With {.Guid = "6ced9a4b-4195-4416-b9f6-1183898d5e8d", .Code = "RCD A 2P", .Field = Material.ApplicationsField.ResidualCurrentProtection, .Poles = 2, .Dummy = False},
+                           New With {.Guid = "b0b2dc4e-aa08-412a-b0fa-f85876f1defb", .Code = "Disconnector 2P", .Field = Material.ApplicationsField.Switching, .Poles = 2, .Dummy = False},
+                           New With {.Guid = "aa3df0a2-e659-4adc-9c1d-f944494b94e8", .Code = "Disconnector 3P+N", .Field = Material.ApplicationsField.Switching, .Poles = 4, .Dummy = False},
+                           New With {.Guid = "ae9f73c4-8447-46c8-8806-ea160abde040", .Code = "Indicator 3P", .Field = Material.ApplicationsField.Indication, .Poles = 3, .Dummy = False},
+                           New With {.Guid = Guid.NewGuid.ToString, .Code = "Dummy", .Field = Material.ApplicationsField.Other, .Poles = 1, .Dummy = True}}
+                id += 1
+                Dim mat As New Material With {.ID = id, .guid = New Guid(m.Guid), .Code = m.Code, .NameEnglish = m.Code, .ApplicationField = m.Field, .Poles = m.Poles, .IsDummy = m.Dummy}
+                If m.Field = Material.ApplicationsField.OverCurrentProtection Then
+                    mat.ProtectiveDevice = Material.ProtectiveDeviceTypes.MCB
+                    mat.CharacteristicsGroup = Characteristics.SharedLib.Groups(0)
+                End If
+                subCategory.Materials.Add(mat)
+            Next
+            lib1.SaveAs(fileName)
         End Sub
 
         ''' <summary>The new-project template, written when missing.</summary>

@@ -40,7 +40,7 @@ Namespace Calculations
       If s.HeatingType = SurfaceHeatingType.ToGround Then AddGroundInfo()
       info.Add("")
       ' A heated basement shows the equivalent U from EN12831.GetUEquiv instead of the surface U.
-      Dim U As Double = If(s.ContactType = SurfaceContactType.HeatedBasement, CDbl(EN12831.GetUEquiv(s)), s.U)
+      Dim U As Double = If(s.ContactType = SurfaceContactType.ToGround, CDbl(EN12831.GetUEquiv(s)), s.U)
       Dim c As Decimal = EN12831.GetSurfaceCoefficient(heatingRoom, s)
       ' The result on the right comes from GetSurfaceSubTotal and is formatted on its own. It is
       ' not the product of the rounded factors shown to its left.

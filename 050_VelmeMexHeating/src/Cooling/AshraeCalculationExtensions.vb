@@ -357,14 +357,14 @@ Namespace Cooling
         ''' </summary>
         Public Function CalculateHeatGainFromSkylitesSolar(room As Room, month As Integer) As HourlyComponent
             Dim globe = From g In room.Surfaces
-                        Where g.CoolingType = SurfaceCoolingType.Skylight
+                        Where g.CoolingType = SurfaceCoolingType.Skylite
                         Select calc = AshraeLegacyFunctions.FindHeatGainSolarFromSurface(month, room, g)
             Return New HourlyComponent(Nothing, room, month, Component.Key.HG_SKYLITE_SOLAR, globe, 1.0)
         End Function
 
         Public Function CalculateHeatGainFromSkylitesConvective(room As Room, month As Integer) As HourlyComponent
             Dim globe = From g In room.Surfaces
-                        Where g.CoolingType = SurfaceCoolingType.Skylight
+                        Where g.CoolingType = SurfaceCoolingType.Skylite
                         Select calc = GetHeatGainConvectiveFromSurface(room, month, g)
             Return New HourlyComponent(Nothing, room, month, Component.Key.HG_SKYLITE_CONVECTIVE, globe, 1.0)
         End Function

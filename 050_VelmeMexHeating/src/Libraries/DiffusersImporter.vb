@@ -27,7 +27,7 @@ Namespace Libraries
         Private polylinesDict As Dictionary(Of String, Polyline)
 
         Private Function GetLines(ByVal filename As String) As String()
-            Dim text As String = Resources.GetEmbeddedTextFile(Assembly.GetExecutingAssembly(), filename)
+            Dim text As String = TSystem.Resources.GetEmbeddedTextFile(Assembly.GetExecutingAssembly(), filename)
             ' Splits on Environment.NewLine, which is CRLF on Windows, and drops blank lines. A
             ' file saved with bare LF endings comes back as a single line.
             Return text.Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)

@@ -690,7 +690,7 @@ Namespace Libraries
             Dim _vaMetersDefaultList() As Double = {0.05, 0.075, 0.1, 0.15, 0.2, 0.225, 0.3, 0.375} 'entries in meter 
             ' One Polyline instance is cleared and refilled for every curve, and once more for the
             ' qA line.
-            Dim pl As New Polyline(closedFlag:=False)
+            Dim pl As New VelmeMex.Geometry.Polyline(bIsClosed:=False)
             For Each vaDefault In _vaMetersDefaultList.ToList
                 pl.Vertexes.Clear()
                 pl.Vertexes.Add(New Vertex(0, 0))

@@ -499,7 +499,7 @@ Namespace Products
             Dim pline2 As New Geometry.Polyline
             Dim pLine3 As Geometry.Polyline =
                 GetFilletedPolylineOutDoorUnit(
-                    Constants.FanLocationSide.Front,
+                    Drawings.Constants.FanLocationSide.FrontSide,
                     pLocationPoint0,
                     H1, W1, D1,
                     pline1, pline2)

@@ -401,7 +401,7 @@ Public Class HRVModel
 
 		' This runs after every figure is added, so the ordering covers the text, arrows and
 		' spigots.
-		Architectural.Sketches.Sketcher2D.SetDrawOrder(models2d)
+		Architectural.Sketches.Sketcher2D.SetDrawOrder(models2d, "012")
 
 		Return models2d
 	End Function

@@ -471,9 +471,9 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
 
 
         ' In Meters
-        Dim BC2Length As Double = Units.ConvertDimensionsToLength(Me.Length, GetType(mSchema))
-        Dim BC2Depth As Double = Units.ConvertDimensionsToLength(Me.Depth, GetType(mSchema))
-        Dim BC2Height As Double = Units.ConvertDimensionsToLength(Me.Height, GetType(mSchema))
+        Dim BC2Length As Double = Units.ConvertDimensionsToLength(Me.Length, Units.Length.meter)
+        Dim BC2Depth As Double = Units.ConvertDimensionsToLength(Me.Depth, Units.Length.meter)
+        Dim BC2Height As Double = Units.ConvertDimensionsToLength(Me.Height, Units.Length.meter)
 
 
         Dim ControlBaseFace_Hor As New Polyline

@@ -680,7 +680,7 @@ Public Class HeatPumpModel
 
         Dim pMachineryOutline As New Polyline
         Dim pMotorOutline As New Polyline
-        Dim pMachine As Polyline = GetFilletedPolylineOutDoorUnit(FanLocationSide.Front, pt, H1, W1, D1, pMachineryOutline, pMotorOutline)
+        Dim pMachine As Polyline = GetFilletedPolylineOutDoorUnit(FanLocationSide.FrontSide, pt, H1, W1, D1, pMachineryOutline, pMotorOutline)
         Dim outDoorUnitPolyline As vdPolyline = pMachine.ToVdPolyline(Document, pColor, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, fColor)
         outDoorUnitPolyline.Label = "012"
         unitList.Add(outDoorUnitPolyline)

@@ -36,7 +36,7 @@ Public Class ModelDrawings
             max_Q = model.TechnicalData.LastItem.Q
         End If
 
-        Dim polyline As New Polyline
+        Dim polyline As New VelmeMex.Geometry.Polyline
         For Each data_row As AirDiffuserTechnicalDataRow In model.TechnicalData
             ' Rows with Q of zero or less add no vertex, but they can still set min_Q or max_Q
             ' above.

@@ -531,7 +531,7 @@ Namespace Products
             ControlBaseFace = New Polyline
             For Each item In New List(Of Point) From {p1is, p1, p2_, p3}
                 Dim ps = item.Polar(Angle - HalfPi, 0.001)
-                ControlBaseFace.Vertexes.Add(New Vertex(ps, 0))
+                ControlBaseFace.Vertexes.Add(New VelmeMex.Geometry.Vertex(ps, 0))
 
             Next
 
@@ -731,7 +731,7 @@ Namespace Products
             ' The 2D outdoor outline is always drawn with the fans on the top side, whatever
             ' FanLocation the table holds. This differs from the 3D figures, which follow the
             ' table.
-            Dim g = GetFilletedPolylineOutDoorUnit(Drawings.Constants.FanLocationSide.Top, p0, H1, W1, D1, pointArray1, pointArray2)
+            Dim g = GetFilletedPolylineOutDoorUnit(Drawings.Constants.FanLocationSide.TopSide, p0, H1, W1, D1, pointArray1, pointArray2)
             Dim pL As vdPolyline = g.ToVdPolyline(Document, penColor, VdConstLineWeight.LW_0,
                      Polyline.ClosedFlagArgument.Closed, fillColor, False, "", Nothing)
             pL.Label = "012"

@@ -175,7 +175,7 @@ Namespace Products
                 ' Each notch point is pushed 0.001 beyond the footprint so the grey control face
                 ' does not share a plane with the body.
                 Dim p9F03b1 As Point = p9F03.Polar(Angle - (Math.PI / 2), 0.001)
-                ControlBaseFace.Vertexes.Add(New Vertex(p9F03b1))
+                ControlBaseFace.Vertexes.Add(New VelmeMex.Geometry.Vertex(p9F03b1))
             Next
             Return pl140
         End Function

@@ -192,7 +192,7 @@ Namespace Reports
 
                 ' The right-hand value is the type's own U, not 1/RTol. With layers of R 0.1250
                 ' and 0.5000, the middle term reads 1/0.6250.
-                Ustr = "U = 1/ " & SpecialCharacter.Insert(Symbol.Sigma) & "R<sub>i</sub> = 1/" & RTol.ToString("N4") & " = " & Ustr
+                Ustr = "U = 1/ " & SpecialCharacter.Insert(VelmeMex.Documents.Symbol.Summation) & "R<sub>i</sub> = 1/" & RTol.ToString("N4") & " = " & Ustr
                 .AddCell(Ustr, _doc.GetStyle("SmallLabel"), Nothing, colspan:=8, rowSpan:=2)
             End With
 

@@ -69,7 +69,7 @@ Namespace Reports
             ' Αρχικοποίηση header - footer.
             InitializeHeaderFooter()
 
-            Content.Add(ReportSectionTitle(_Doc, PageNetWidth, Title, _Strings.LocalizedString("%%Project%%"), _RS.Office & " " & _Project.Name))
+            Content.Add(Template.ReportSectionTitle(_Doc, PageNetWidth, Title, _Strings.LocalizedString("%%Project%%"), _RS.Office & " " & _Project.Name))
 
             Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.NotSet))
 

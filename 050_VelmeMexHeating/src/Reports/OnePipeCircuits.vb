@@ -62,7 +62,7 @@ Namespace Reports
             Content.Clear()
             InitializeHeaderFooter()
 
-            Content.Add(ReportSectionTitle(_doc, PageNetWidth, Title, _strings.LocalizedString("%%Project%%"), $"{_RS.Office} {_project.Name}"))
+            Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, _strings.LocalizedString("%%Project%%"), $"{_RS.Office} {_project.Name}"))
 
             ' Each manifold gets a spacer line, its identification table and its circuit table, in
             ' that order.

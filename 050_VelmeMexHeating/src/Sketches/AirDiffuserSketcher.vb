@@ -34,7 +34,7 @@ Public Class AirDiffuserSketcher
         If Not (diff.IsLegendVisible AndAlso sketchType <> SketchType.Pale) OrElse sketchType = SketchType.Preview Then
 
             sketch.Figures.AddRange(GetSketch2DWithoutLegend(document, diff, selected, sketchType).Figures)
-            Sketcher2D.SetDrawOrder(sketch.Figures)
+            Sketcher2D.SetDrawOrder(sketch.Figures, "012")
 
             If Not diff.IsLegendVisible Then
                 ' The name text is added after SetDrawOrder, so it is not reordered. With a

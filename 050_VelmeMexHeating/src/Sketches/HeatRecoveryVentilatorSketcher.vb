@@ -26,7 +26,7 @@ Public Class HeatRecoveryVentilatorSketcher
         If Not (HRV.IsLegendVisible AndAlso sketchType <> SketchType.Pale) OrElse sketchType = SketchType.Preview Then
 
             sketch.Figures.AddRange(GetSketch2DWithoutLegend(document, HRV, selected, sketchType).Figures)
-            Sketcher2D.SetDrawOrder(sketch.Figures)
+            Sketcher2D.SetDrawOrder(sketch.Figures, "012")
 
             If Not HRV.IsLegendVisible Then
                 ' The name text is added after SetDrawOrder, so it is not reordered. With a

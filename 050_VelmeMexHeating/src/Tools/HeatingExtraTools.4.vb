@@ -231,7 +231,7 @@ Namespace Tools
         ''' A room with no project counterpart gets no legend lines.
         ''' </summary>
         Public Function GetRoomLegendTexts(room As Architectural.Elements.Room) As List(Of String) Implements IEditingTools.GetRoomLegendTexts
-            Dim ProjectRoom As Heating.Models.Room = _project.GetRoom(room)
+            Dim ProjectRoom As Heating.Room = _project.GetRoom(room)
             If ProjectRoom Is Nothing Then Return New List(Of String)
             Dim RoomTexts As New List(Of String)
             ' Heated rooms show area, volume and load. Unheated rooms show only the bu value.

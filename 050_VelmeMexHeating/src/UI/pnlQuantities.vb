@@ -62,7 +62,7 @@ Namespace UI
     Private WithEvents _ToolSet As Toolsets.Toolset
     Private WithEvents _xGrid As XGrid
 
-    Private _Estimate As Surveyor(Of Item)
+    Private _Estimate As Surveyor(Of QuantityEstimation.Item)
     Private _libPricingCatalogue As Catalogue
 
 #End Region

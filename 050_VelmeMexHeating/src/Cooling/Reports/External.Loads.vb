@@ -68,9 +68,9 @@ Public Class ExternalLoads
 
     t.AddCells(headers, Nothing, headerColor, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Center, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, Table.Cell.TextOrientations.Horizontal)
 
-    ' Terminal units and air terminal units never get a row. Numbering follows this filtered list,
+    ' Non-participating surfaces (terminal units and the like) never get a row. Numbering follows this filtered list,
     ' so the numbers have no gaps.
-    Dim surfaces As List(Of Surface) = room.Surfaces.Where(Function(s) Not {SurfaceCoolingType.TerminalUnit, SurfaceCoolingType.AirTerminalUnit}.Contains(s.CoolingType)).ToList()
+    Dim surfaces As List(Of Surface) = room.Surfaces.Where(Function(s) Not {SurfaceCoolingType.NonParticipating}.Contains(s.CoolingType)).ToList()
 
     For iSurface As Integer = 0 To surfaces.Count - 1
 

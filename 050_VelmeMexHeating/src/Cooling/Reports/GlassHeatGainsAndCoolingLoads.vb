@@ -75,7 +75,7 @@ Namespace Cooling.Reports
             ForceEvenPageCount = True
             InitializeHeaderFooter()
 
-            Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, ""))
+            Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, "", ""))
             Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
             Content.Add(GetHeaderTable())
             Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmallLabel")))

@@ -55,7 +55,7 @@ Namespace Cooling.Reports
             ' pages.
             Me.ForceEvenPageCount = True
             InitializeHeaderFooter()
-            Me.Content.Add(Template.ReportSectionTitle(_doc, Me.PageNetWidth, Title))
+            Me.Content.Add(Template.ReportSectionTitle(_doc, Me.PageNetWidth, Title, "", ""))
             Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall"), -1))
             Me.Content.Add(GetHeaderTable)
             Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmallLabel"), -1))

@@ -432,13 +432,13 @@ Partial Public Class pnlAirDiffuserModelSpecific
         If VDGraph.ActiveDocument Is Nothing Then Exit Sub
 
         VDGraph.ActiveDocument.Document.Model.Entities.EraseAll()
-        VDGraph.ActiveDocument.Redraw()
+        VDGraph.ActiveDocument.Redraw(True)
     End Sub
     Private Sub UpdateGraph()
         If _currentModel Is Nothing Then Exit Sub
         If VDGraph.ActiveDocument Is Nothing Then Exit Sub
         VDGraph.ActiveDocument.Document.Model.Entities.EraseAll()
-        VDGraph.ActiveDocument.Redraw()
+        VDGraph.ActiveDocument.Redraw(True)
 
         ' The chart document wrapper is created once and reused for every redraw of VDGraph.
         If _docGraph Is Nothing Then _docGraph = New Document(VDGraph)
@@ -497,7 +497,7 @@ Partial Public Class pnlAirDiffuserModelSpecific
 
         VDGraph.BringToFront()
         VDGraph.ActiveDocument.ZoomExtents()
-        VDGraph.ActiveDocument.Redraw()
+        VDGraph.ActiveDocument.Redraw(True)
     End Sub
 
     Public Sub EndVDAction() Implements IPanelWithVdraw.EndVDAction

@@ -21,7 +21,7 @@ Public Class RoomHeatLossesThroughDiffTemp
     Friend Function GetElements() As List(Of VelmeMex.Documents.Element)
 
         Dim surfaces = heatRoom.GetSurfaces(SurfaceHeatingType.ToHeatedSpace_DifferentTemperature).ToList()
-        Dim toBothSides = heatRoom.ArchRoom.ThermalBridges.Where(Function(b) (Not b.Surface Is Nothing AndAlso b.Surface.ContactType = SurfaceContactType.diffTemp) OrElse b.ContactType = SurfaceHeatingType.ToHeatedSpace_DifferentTemperature).ToList()
+        Dim toBothSides = heatRoom.ArchRoom.ThermalBridges.Where(Function(b) (Not b.Surface Is Nothing AndAlso b.Surface.ContactType = SurfaceContactType.ToHeated) OrElse b.ContactType = SurfaceHeatingType.ToHeatedSpace_DifferentTemperature).ToList()
 
         ' A room with no such surfaces gets no section at all, not even a heading.
         If Not surfaces.Any() Then Return New List(Of VelmeMex.Documents.Element)

@@ -22,7 +22,7 @@ Namespace Reports.HeatLoad
                                                                                                   ' A bridge counts as exterior if the surface it sits
                                                                                                   ' on is external, or if it has no surface but its
                                                                                                   ' own contact type is external.
-                                                                                                  Return (b.Surface IsNot Nothing AndAlso b.Surface.ContactType = SurfaceContactType.ExternalSurfaceContact) OrElse b.ContactType = SurfaceContactType.ExternalSurfaceContact
+                                                                                                  Return (b.Surface IsNot Nothing AndAlso b.Surface.ContactType = SurfaceContactType.ToExterior) OrElse b.ContactType = SurfaceContactType.ToExterior
                                                                                               End Function).ToList
             ' When the room has no exterior surfaces nothing is emitted at all, not even the
             ' title, and exterior thermal bridges of that room are left out too.

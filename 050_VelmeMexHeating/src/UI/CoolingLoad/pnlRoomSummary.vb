@@ -21,11 +21,11 @@ Namespace UI.CoolingLoad
   Public Partial Class pnlRoomSummary
     Implements Undo.IDataChanger, IReceivesActions, IHasHelp
 
-    Public Event DataChanged(ByVal Action As Undo.IUndoable, ByVal o As Object) Implements Undo.IDataChanger.DataChanged
+    Public Event DataChanged As Undo.IDataChanger.DataChangedEventHandler Implements Undo.IDataChanger.DataChanged
     Dim WithEvents _Controls As XControlList
 
-    Private project As Models.HeatingProject
-    Private ActiveRoom As Models.Room
+    Private project As HeatingProject
+    Private ActiveRoom As Room
 
     Public ReadOnly Property HelpTopic As String Implements IHasHelp.HelpTopic
       Get
@@ -33,7 +33,7 @@ Namespace UI.CoolingLoad
       End Get
     End Property
 
-    Public Sub New(project As Models.HeatingProject, reloadTreeAction As Action)
+    Public Sub New(project As HeatingProject, reloadTreeAction As Action)
       ' This call is required by the Windows Form Designer.
       InitializeComponent()
       Me.project = project

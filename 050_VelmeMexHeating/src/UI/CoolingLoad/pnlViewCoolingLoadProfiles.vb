@@ -158,8 +158,8 @@ Public Class pnlViewCoolingLoadProfiles
         Dim MonthAndLoadTypeRibbonGroup As New RibbonGroup("GroupMonthAndLoadType", caption)
         MonthAndLoadTypeRibbonGroup.ToolsLayoutDirection = RibbonGroup.LayoutDirection.Vertical
         Dim LoadTypeCombo As Toolsets.Combobox = New Toolsets.Combobox("ComboLoadType", Toolsets.Combobox.ComboboxStyle.DropDownList, 100)
-        LoadTypeCombo.Items.Add(New ComboboxItem(CoolingLoadType.SpaceLoad, SimpleLocalization.L("Space Load", "Φορτίο Χώρου"), ""))
-        LoadTypeCombo.Items.Add(New ComboboxItem(CoolingLoadType.CoilLoad, SimpleLocalization.L("Coil Load", "Φορτίο Στοιχείου"), ""))
+        LoadTypeCombo.Items.Add(New Toolsets.ComboboxItem(CoolingLoadType.SpaceLoad, SimpleLocalization.L("Space Load", "Φορτίο Χώρου"), ""))
+        LoadTypeCombo.Items.Add(New Toolsets.ComboboxItem(CoolingLoadType.CoilLoad, SimpleLocalization.L("Coil Load", "Φορτίο Στοιχείου"), ""))
         ' Starts on space load to match the panel's initial loadType.
         LoadTypeCombo.Value = CoolingLoadType.SpaceLoad
         MonthAndLoadTypeRibbonGroup.Tools.Add(LoadTypeCombo)
