@@ -6,6 +6,11 @@ Imports System.Text
 ''' </summary>
 Public Class Style
 
+    ''' <summary>
+    ''' The font size, in points, of the plain text and table cells of the standard template.
+    ''' </summary>
+    Public Const StandardFontSizeInPoints As Single = 9
+
     Private _Name As String
     Private _Type As StyleType
     Private _FontName As String

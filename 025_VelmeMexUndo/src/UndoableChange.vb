@@ -17,6 +17,8 @@ Imports VelmeMex.TSystem.ComponentModel
         AddObject
         DeleteObject
         ChangePropertyValue
+        ''' <summary>An object moved: its position data changed.</summary>
+        DataMove
         ''' <summary>Other names the callers use: an object added to a list.</summary>
         Addition = AddObject
         AddToList = AddObject

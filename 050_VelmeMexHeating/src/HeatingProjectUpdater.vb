@@ -776,7 +776,7 @@ Public Class HeatingProjectUpdater
     Private Sub hv1010_FillRadiatorSettingsReferences(ByVal HeatProj As HeatingProject)
         Dim radSettings As RadiatorSettings = HeatProj.RadiatorSettings
 
-        Dim UINLib As Piping.Products.PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, Libraries.LibraryType.User, HeatProj.Units)
+        Dim UINLib As Piping.Products.PipeAccessoriesLibrary = VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.User, HeatProj.Units)
 
         radSettings.Project = HeatProj
         If radSettings.ThermostaticHead Is Nothing Then

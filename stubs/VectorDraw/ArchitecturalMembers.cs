@@ -140,7 +140,9 @@ namespace VectorDraw.Professional.vdObjects
             None = 0, UseLineWeight = 1, UseTrueTypeFonts = 2, UseImageCompression = 4,
             FitPageOnExport = 8, SetColorToBlack = 16, ForceScreenFontsEmbedding = 32, ExportEntityData = 64,
             ExportLayers = 128, ExportSolidFill = 256, PrintArea = 512, ObjectsWithWideLine = 1024,
-            modelSpace = 2048, paperSpace = 4096, ActiveLayout = 8192
+            modelSpace = 2048, paperSpace = 4096, ActiveLayout = 8192,
+            // The 3-D model embedded in the PDF: as PRC or U3D data, readable from Acrobat 6 on.
+            PDF_3Dprc = 16384, PDF_Acrobat6 = 32768, PDF_U3D = 65536
         }
         public PDFExportPropertiesFlags PDFExportProperties { get; set; }
         /// <summary>The drawing's subject line, kept with the file (symbols keep "Name=Value" pairs here).</summary>

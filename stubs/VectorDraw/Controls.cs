@@ -27,6 +27,8 @@ namespace VectorDraw.Professional.Control
         public event vdMouseEventHandler vdMouseMove;
         public event vdMouseEventHandler vdMouseWheel;
         public event vdMouseLeaveEventHandler vdMouseLeave;
+        /// <summary>Raised when the control gets a new document, and when its document starts anew.</summary>
+        public event EventHandler AfterNewDocument;
 
         /// <summary>The document shown; created on first use (raising InitializeDocument).</summary>
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
@@ -37,7 +39,9 @@ namespace VectorDraw.Professional.Control
                 if (_document == null)
                 {
                     _document = new vdDocument();
+                    _document.AfterNewDocument += OnDocumentNew;
                     InitializeDocument?.Invoke(_document);
+                    AfterNewDocument?.Invoke(this, EventArgs.Empty);
                 }
                 return _document;
             }
@@ -45,9 +49,17 @@ namespace VectorDraw.Professional.Control
 
         public void SetActiveDocument(vdDocument document)
         {
+            if (_document != null) _document.AfterNewDocument -= OnDocumentNew;
             _document = document;
-            if (document != null) InitializeDocument?.Invoke(document);
+            if (document != null)
+            {
+                document.AfterNewDocument += OnDocumentNew;
+                InitializeDocument?.Invoke(document);
+                AfterNewDocument?.Invoke(this, EventArgs.Empty);
+            }
         }
+
+        private void OnDocumentNew(object sender, EventArgs e) { AfterNewDocument?.Invoke(this, e); }
 
         [Browsable(false)]
         public vdLayout LayOut { get { return ActiveDocument.ActiveLayOut; } }

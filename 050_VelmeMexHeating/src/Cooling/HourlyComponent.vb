@@ -12,6 +12,7 @@ Namespace Cooling
     End Class
 
     Public Module HourlyComponentExtensions
+        <System.Runtime.CompilerServices.Extension>
         Public Function ToResultRows(items As IEnumerable(Of HourlyComponent), powerUnit As Units.Power) As IEnumerable(Of HourlyComponentTableRow)
             Return items.Select(Function(i) i.ToResultRow(powerUnit))
         End Function
@@ -39,6 +40,7 @@ Namespace Cooling
             Return Tabulated(items.Select(Function(i) i.ToResultRow(Units.Power.Watt)))
         End Function
 
+        <System.Runtime.CompilerServices.Extension>
         Public Function Tabulated(items As IEnumerable(Of HourlyComponentTableRow)) As String
             ' Rows are sorted by GroupName, and columns follow GetOrderedPropertyNames.
             Dim stringTable As New TSystem.Text.Table(Of HourlyComponentTableRow)(items.OrderBy(Function(i) i.GroupName), HourlyComponentTableRow.GetOrderedPropertyNames())

@@ -284,7 +284,7 @@ Namespace Elements
         ''' <summary>
         ''' Length of the model [mm].
         ''' </summary>
-        Protected ReadOnly Property Length As Double
+        Public ReadOnly Property Length As Double
             Get
                 Select Case True
                     Case TypeOf ProductModel Is RadiatorModel : Return DirectCast(ProductModel, RadiatorModel).Length
@@ -298,7 +298,7 @@ Namespace Elements
         ''' <summary>
         ''' Height of the model [mm].
         ''' </summary>
-        Protected ReadOnly Property Height As Double
+        Public ReadOnly Property Height As Double
             Get
                 Select Case True
                     Case TypeOf ProductModel Is RadiatorModel : Return DirectCast(ProductModel, RadiatorModel).Height
@@ -312,7 +312,7 @@ Namespace Elements
         ''' <summary>
         ''' Depth of the model [mm]; a cylinder's depth is its diameter.
         ''' </summary>
-        Protected ReadOnly Property Depth As Double
+        Public ReadOnly Property Depth As Double
             Get
                 Select Case True
                     Case TypeOf ProductModel Is RadiatorModel : Return DirectCast(ProductModel, RadiatorModel).Depth
@@ -356,7 +356,7 @@ Namespace Elements
         ''' </summary>
         Public ReadOnly Property ModelDimensions As String
             Get
-                If Project.Units.Unit_Dimensions = DimensionsUnit.mm Then
+                If Project.Units.Unit_Dimensions = VelmeMex.Units.Dimensions.mm Then
                     Return String.Format("{0:N0}x{1:N0}x{2:N0} mm", Length, Height, Depth)
                 Else
                     Return String.Format("{0:N2}x{1:N2}x{2:N2} in", Length, Height, Depth)

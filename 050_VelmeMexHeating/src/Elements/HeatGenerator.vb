@@ -309,7 +309,7 @@ Namespace Elements
                 ' decimals, in the order length x height x depth. For example, 600, 850 and 400 mm
                 ' give "600x850x400 mm". N0 also inserts the culture's group separator, as in
                 ' 1,200.
-                If Project.Units.Unit_Dimensions = DimensionsUnit.mm Then
+                If Project.Units.Unit_Dimensions = VelmeMex.Units.Dimensions.mm Then
                     Dim L1 As String = String.Format("{0:N0}x{1:N0}x{2:N0} mm", Length, Height, Depth)
                     Return L1
                 Else

@@ -746,7 +746,7 @@ Namespace Libraries
         ''' <summary>
         ''' The default of 1 is OccupiedArea.
         ''' </summary>
-        Private _HeatedAreaUse As New TInteger(1, DefaultValue:=1)
+        Private _HeatedAreaUse As New TInteger(1)
         Public Enum HeatedAreaUses
             PeripheralArea = 0
             OccupiedArea = 1
@@ -1134,7 +1134,7 @@ Namespace Libraries
                 ElseIf x1 > 0.15 Then
                     VALeft = 0.15 : VARight = 0.18 : LamdaLeft = 1.064 : LamdaRight = 1.059
                 End If
-                Dim coefficients = polynomial({New Double() {VALeft, LamdaLeft}, New Double() {VARight, LamdaRight}})
+                Dim coefficients = Math.Util.polynomial({New Double() {VALeft, LamdaLeft}, New Double() {VARight, LamdaRight}})
                 Return (coefficients(0) * x1 + coefficients(1))
             End Get
         End Property
@@ -1445,7 +1445,7 @@ Namespace Libraries
                 ElseIf Rb_W > 0.1 Then
                     VALeft = 0.1 : VARight = 0.15 : LamdaLeft = 1.156 : LamdaRight = 1.134
                 End If
-                Dim coefficients = polynomial({New Double() {VALeft, LamdaLeft}, New Double() {VARight, LamdaRight}})
+                Dim coefficients = Math.Util.polynomial({New Double() {VALeft, LamdaLeft}, New Double() {VARight, LamdaRight}})
                 Return (coefficients(0) * Rb_W + coefficients(1))
             End Get
         End Property

@@ -389,7 +389,7 @@ Namespace Products
             MyBase.New()
         End Sub
 
-        Public Sub New(type As Libraries.LibraryType)
+        Public Sub New(type As VelmeMex.Libraries.LibraryType)
             ' The library is always created with a new Units instance here.
             MyBase.New(Categories.Cat_AirDiffusers, type, New Units())
         End Sub
@@ -399,7 +399,7 @@ Namespace Products
         ''' type's folder, and opens it. For type 9999 it first creates the file if the file is
         ''' missing.
         ''' </summary>
-        Public Shared Function GetLibrary(type As Libraries.LibraryType, units As Units) As AirDiffusersLibrary
+        Public Shared Function GetLibrary(type As VelmeMex.Libraries.LibraryType, units As Units) As AirDiffusersLibrary
 
             Dim res As New AirDiffusersLibrary(type)
 
@@ -414,7 +414,7 @@ Namespace Products
             If Not IO.File.Exists(res.Filename) AndAlso type = 9999 Then 'Library
                 res.SaveAs(res.Filename)
             End If
-            Libraries.ObjectLibrary.Open(res)
+            VelmeMex.Libraries.ObjectLibrary.Open(res)
 
             ' View units are updated only after Open, so they apply to what was loaded.
             res.UpdateViewUnits()

@@ -95,7 +95,7 @@ Namespace Products
             Get
                 ' NameOf yields "OU_LiquidPort1" and "OU_GasPort2". These are the same prefixes
                 ' used by the dotted names in the visible-property and group lists.
-                Return {NameOf(OU_LiquidPort1), NameOf(OU_GasPort2)}
+                Return {NameOf(DXAirConditionerOutDoorUnitModel.OU_LiquidPort1), NameOf(DXAirConditionerOutDoorUnitModel.OU_GasPort2)}
             End Get
         End Property
 
@@ -374,7 +374,7 @@ Namespace Products
             Get
                 ' NameOf yields "IU_LiquidPort1" and "IU_GasPort2", matching the IU_ prefixes in
                 ' the lists of this table.
-                Return {NameOf(IU_LiquidPort1), NameOf(IU_GasPort2)}
+                Return {NameOf(DXAirConditionerInDoorUnitModel.IU_LiquidPort1), NameOf(DXAirConditionerInDoorUnitModel.IU_GasPort2)}
             End Get
         End Property
 
@@ -487,7 +487,7 @@ Namespace Products
             Get
                 ' Only the outdoor unit ports are returned here. The IU_ port positions appear
                 ' only in the visible-property and group lists.
-                Return {NameOf(OU_LiquidPort1), NameOf(OU_GasPort2)}
+                Return {NameOf(DXAirConditionerSplitSystemModel.OU_LiquidPort1), NameOf(DXAirConditionerSplitSystemModel.OU_GasPort2)}
             End Get
         End Property
 

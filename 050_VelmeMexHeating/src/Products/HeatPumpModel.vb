@@ -617,9 +617,9 @@ Public Class HeatPumpModel
             ' puts them on the indoor unit box (W2, D2, H2).
             Select Case HeatPumpTable.HeatPumpType
                 Case HeatPumpTypes.Monobloc
-                    pa = Port1.GetVectorOnSurface(Geometry.Point.Zero, 0, W1, D1, H1, ModelConnection.Directions.In)
+                    pa = Me.Port1.GetVectorOnSurface(Geometry.Point.Zero, 0, W1, D1, H1, ModelConnection.Directions.In)
                 Case Else
-                    pa = Port1.GetVectorOnSurface(Geometry.Point.Zero, 0, W2, D2, H2, ModelConnection.Directions.In)
+                    pa = Me.Port1.GetVectorOnSurface(Geometry.Point.Zero, 0, W2, D2, H2, ModelConnection.Directions.In)
             End Select
             ' Me.Port1 is needed here because the local Port1 hides the property. The inlet is
             ' tagged as hot water return and drawn blue.
@@ -655,9 +655,9 @@ Public Class HeatPumpModel
             ' Same placement rule as the inlet, so both ports always sit on the same unit.
             Select Case HeatPumpTable.HeatPumpType
                 Case HeatPumpTypes.Monobloc
-                    pa = Port2.GetVectorOnSurface(Geometry.Point.Zero, 0, W1, D1, H1, ModelConnection.Directions.Out)
+                    pa = Me.Port2.GetVectorOnSurface(Geometry.Point.Zero, 0, W1, D1, H1, ModelConnection.Directions.Out)
                 Case Else
-                    pa = Port2.GetVectorOnSurface(Geometry.Point.Zero, 0, W2, D2, H2, ModelConnection.Directions.Out)
+                    pa = Me.Port2.GetVectorOnSurface(Geometry.Point.Zero, 0, W2, D2, H2, ModelConnection.Directions.Out)
             End Select
             ' Me.Port2 is needed because the local Port2 hides the property. The outlet is tagged
             ' as hot water supply and drawn red.

@@ -396,10 +396,10 @@ Public Class UFHPlateModel
         If borderColor = Nothing Then borderColor = fillColor
 
         GetModel2DFigures.Add(GetRectangle.ToVdPolyline(Document.vdDoc, borderColor, , fillColor))
-        GetModel2DFigures(GetModel2DFigures.Count - 1).Label = "003"
+        GetModel2DFigures.Item(GetModel2DFigures.Count - 1).Label = "003"
         For Each Linea As Polyline In Me.Paths
             GetModel2DFigures.Add(Linea.ToVdPolyline(Document.vdDoc, penColor))
-            GetModel2DFigures(GetModel2DFigures.Count - 1).Label = "004"
+            GetModel2DFigures.Item(GetModel2DFigures.Count - 1).Label = "004"
 
         Next
     End Function
@@ -411,7 +411,7 @@ Public Class UFHPlateModel
             ' render.
             _docHelper.ClearEntities()
             _docHelper.vdDoc.ActiveLayOut.BkColorEx = Color.White
-            _docHelper.AddFigures(Me.GetModel2DFigures(_docHelper, Color.Black, Color.White, Color.Black))
+            _docHelper.AddFigures(Me.GetModel2DFigures(_docHelper, Color.Black, Color.White, Color.Black), "")
             Dim w As Integer = 50
             Dim h As Integer = 50
             _CachedThumbnail = VelmeMex.Drawings.Export.DocumentToImage(_docHelper.vdDoc, w, h)

@@ -227,7 +227,7 @@ Namespace Reports
             End If
 
             _vdDoc.Redraw(True)
-            Return vdUtil.Documents.DocumentToImage(_vdDoc, Color.White, maxWidth:=250, maxheigth:=250, RemovePaperArea:=False)
+            Return vdUtil.Documents.DocumentToImage(_vdDoc, Color.White, 250, 250)
         End Function
 
         Private Function GetCTPdf(conType As ConstructionType, units As Units) As String

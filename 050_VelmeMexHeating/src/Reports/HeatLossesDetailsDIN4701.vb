@@ -324,7 +324,7 @@ Namespace Reports
             ' Factors within 0.001 of 1 count as no correction and the correction table is left
             ' out. Because this exits the sub, anything added after this point would print only
             ' for rooms with a correction factor.
-            If Math.DoublesAreEqual(_Project.HeatingSettings.CorrectionFactor, 1.0, 0.001) Then Exit Sub
+            If Math.Util.DoublesAreEqual(_Project.HeatingSettings.CorrectionFactor, 1.0, 0.001) Then Exit Sub
 
             Dim cf As Double = _Project.HeatingSettings.CorrectionFactor
             Dim tblCF As New Table(PageNetWidth, {55, 25, 12, 8})

@@ -186,7 +186,7 @@ Public Class HeatLossesListEN12831
             Content.Add(GetBodyTable(flat))
             ' The correction block is added only when the factor differs from 1, compared with a
             ' tolerance rather than exact equality.
-            If Not Math.DoublesAreEqual(_project.HeatingSettings.CorrectionFactor, 1) Then Content.AddRange(GetFlatHeatLoadResultWithCorrectionFactor(flat))
+            If Not Math.Util.DoublesAreEqual(_project.HeatingSettings.CorrectionFactor, 1) Then Content.AddRange(GetFlatHeatLoadResultWithCorrectionFactor(flat))
         Next
 
 

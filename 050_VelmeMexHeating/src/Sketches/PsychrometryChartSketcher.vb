@@ -68,7 +68,7 @@ Namespace Sketches
             Document.ClearEntities()
 
             Dim Figures = CreateAHUFigures(f)
-            Document.AddFigures(Figures)
+            Document.AddFigures(Figures, "")
 
             Document.Redraw(True)
             Document.DisableRedraw = False

@@ -408,7 +408,7 @@ Namespace Tools
                     Case "bu"
                         ' The reduction factor is edited only when exactly one object is selected.
                         If selection.Count = 1 Then
-                            Dim tDtl As Libraries.DataTableLibrary = DirectCast(TOTEE.Libraries.UValues(_project.Units), Libraries.DataTableLibrary)
+                            Dim tDtl As VelmeMex.Libraries.DataTableLibrary = DirectCast(TOTEE.Libraries.UValues(_project.Units), VelmeMex.Libraries.DataTableLibrary)
 
                             Dim dt As DataTable = tDtl.Table("LibBuFactors_EN12831_TableD4").DataTable
                             ' The displayed name column depends on the application language, and

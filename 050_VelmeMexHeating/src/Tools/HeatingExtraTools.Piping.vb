@@ -169,10 +169,10 @@ Namespace Tools
           ' circuits are reversed by reversing a new polyline built from the circuit polyline.
           If circuit.PipeDefinition = Heating.Elements.UnderfloorCircuit.PipeLineDefinitions.Auto Then
             Dim loopStarts As Heating.Elements.UnderfloorCircuit.CircuitStartsWith
-            If circuit.CIRCUIT_STARTS_INDEX = Heating.Elements.UnderfloorCircuit.CircuitStartsWith.Inside Then
-              loopStarts = Heating.Elements.UnderfloorCircuit.CircuitStartsWith.Outside
+            If circuit.CIRCUIT_STARTS_INDEX = Heating.Elements.UnderfloorCircuit.CircuitStartsWith.SupplyPipe Then
+              loopStarts = Heating.Elements.UnderfloorCircuit.CircuitStartsWith.ReturnPipe
             Else
-              loopStarts = Heating.Elements.UnderfloorCircuit.CircuitStartsWith.Inside
+              loopStarts = Heating.Elements.UnderfloorCircuit.CircuitStartsWith.SupplyPipe
             End If
             changes.Add(New UndoableChange(circuit, "CIRCUIT_STARTS_INDEX", loopStarts, circuit.CIRCUIT_STARTS_INDEX))
           Else

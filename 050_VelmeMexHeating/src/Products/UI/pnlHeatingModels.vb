@@ -103,7 +103,7 @@ Public Class pnlHeatingModels
 
             ΧModels.Datasource = Manager.Instance.GetModelsDatasource(pnlProducts.CurrentTable)
 
-            ΧModels.Localize(pnlProducts.Language, True)
+            ΧModels.Localize(VelmeMex.Applications.Application.Current.Language, True)
 
             ClearGroups(GridModels.DisplayLayout)
             For Each grp As Triple(Of String, String(), System.Drawing.Color) In pnlProducts.CurrentTable.ModelGroupProperties
@@ -238,7 +238,7 @@ Public Class pnlHeatingModels
         Next
 
         ' Assets
-        If (Not ActiveLibrary Is Nothing AndAlso ActiveLibrary.Type = LibraryType.Assets) Or pnlProducts.CanEdit Then
+        If (Not ActiveLibrary Is Nothing AndAlso ActiveLibrary.Type = VelmeMex.Libraries.LibraryType.Assets) Or pnlProducts.CanEdit Then
             cmnuCutModels.Enabled = True
             cmnuCopyModels.Enabled = True
             cmnuPasteModels.Enabled = True

@@ -270,7 +270,7 @@ Public Class pnlRadiatorModels
         If pnlProducts.CurrentTable Is Nothing Then Return
 
         Dim vcols() As String = pnlProducts.CurrentTable.ModelVisibleProperties.ToArray
-        _xModels.VisibleColumns = vcols
+        _xModels.VisibleColumns("") = vcols
         ' The list is cleared on every update and refilled only when locked. Empty columns are
         ' hidden only in read-only mode.
         _xModels.HiddenColumnsIfAllRowsEmpty.Clear()
@@ -283,7 +283,7 @@ Public Class pnlRadiatorModels
         _xModels.AllowRowReorder = True
         _xModels.Datasource = Manager.Instance.GetModelsDatasource(pnlProducts.CurrentTable)
         _xModels.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(True)
-        _xModels.Localize(pnlProducts.Language)
+        _xModels.Localize(VelmeMex.Applications.Application.Current.Language)
 
 
         ' Groups are rebuilt from the current table on every update.

@@ -31,7 +31,7 @@ Public Class pnlRoomsList
     ''' </summary>
     Public Sub SetRooms(rooms As IEnumerable(Of Room))
         xGridRooms = New WindowsForms.XGrid(GridRooms, WindowsForms.Infragistics.Grids.GridMode.Extended, Applications.Application.Current.Language, translations, Name)
-        xGridRooms.VisibleColumns = VisibleColumns
+        xGridRooms.VisibleColumns("") = VisibleColumns
         xGridRooms.CurrentUnits = project.Units.GetUnitDescriptions(False)
         xGridRooms.Datasource = rooms.ToList()
         xGridRooms.Localize(Applications.Application.Current.Language, True)
