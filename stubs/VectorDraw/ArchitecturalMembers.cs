@@ -54,6 +54,8 @@ namespace VectorDraw.Render
         public enum Mode { Wire2d = 0, Wire3d = 1, Hide = 2, Shade = 3, ShadeEdge = 4, Render = 5 }
         public enum VdConstPerspectiveMod { PerspectOFF = 0, PerspectON = 1 }
         public enum RenderingQualityMode { Default = 0, HighQuality = 1, Shadows = 2 }
+        /// <summary>How the grid is drawn: as dots or as lines.</summary>
+        public enum GridDrawingStyle { Points = 0, Lines = 1 }
 
         /// <summary>World to screen pixels (identity until a layout sets it).</summary>
         public Matrix World2Pixelmatrix { get; set; } = new Matrix();
@@ -156,6 +158,7 @@ namespace VectorDraw.Professional.vdObjects
 
         public vdToolTipDispProps ToolTipDispProps { get; } = new vdToolTipDispProps();
         public vdGridMeasure GridMeasure { get; } = new vdGridMeasure();
+        public VectorDraw.Render.vdRender.GridDrawingStyle GridStyle { get; set; } = VectorDraw.Render.vdRender.GridDrawingStyle.Points;
         public vdFileProperties FileProperties { get; } = new vdFileProperties();
         /// <summary>The text of the tooltip beside the cursor ("" for none).</summary>
         public string ToolTipText { get; set; } = "";
@@ -171,9 +174,12 @@ namespace VectorDraw.Professional.vdObjects
         /// <summary>The layout user actions run in: the active one.</summary>
         public vdLayout ActionLayout { get { return ActiveLayOut; } }
 
+        private vdDimstyle _activeDimStyle;
+        /// <summary>The dimension style new dimensions take: the one set, else Standard.</summary>
         public vdDimstyle ActiveDimStyle
         {
-            get { return DimStyles.FindName("Standard") ?? DimStyles.FirstOrDefault() ?? DimStyles.Add("Standard"); }
+            get { return _activeDimStyle ?? DimStyles.FindName("Standard") ?? DimStyles.FirstOrDefault() ?? DimStyles.Add("Standard"); }
+            set { _activeDimStyle = value; }
         }
 
         private vdTextStyle _activeTextStyle;
@@ -225,6 +231,8 @@ namespace VectorDraw.Professional.vdObjects
         private readonly VectorDraw.Render.WrapperRender _actionRender = new VectorDraw.Render.WrapperRender();
 
         public bool ShowUCSAxis { get; set; }
+        public bool GridMode { get; set; }
+        public VectorDraw.Render.vdRender.GridDrawingStyle GridStyle { get; set; } = VectorDraw.Render.vdRender.GridDrawingStyle.Points;
         /// <summary>Section planes cutting the 3-D view.</summary>
         public vdArray<vdFigure> Sections { get; } = new vdArray<vdFigure>();
 

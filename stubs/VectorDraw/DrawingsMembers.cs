@@ -127,6 +127,12 @@ namespace vdxFcnv
 
 namespace VectorDraw.Geometry
 {
+    /// <summary>Angular units of dimensions.</summary>
+    public class AUnits
+    {
+        public enum AUnitType { DU_Degrees = 0, DU_DegreesMinutesSeconds = 1, DU_Gradians = 2, DU_Radians = 3 }
+    }
+
     public partial class Box
     {
         public double ZMin { get { return _min.z; } set { _min.z = value; } }
@@ -220,6 +226,15 @@ namespace VectorDraw.Professional.vdObjects
         public string Name { get; set; } = "";
         public double TextHeight { get; set; } = 1;
         public double ArrowSize { get; set; } = 1;
+        public int DecimalPrecision { get; set; } = 4;
+        public double ExtLineDist1 { get; set; }
+        public double ExtLineDist2 { get; set; }
+        public bool ExtLineVisible { get; set; } = true;
+        public double ScaleFactor { get; set; } = 1;
+        public VectorDraw.Professional.Constants.VdConstDimTextVerJust TextVerJust { get; set; } = VectorDraw.Professional.Constants.VdConstDimTextVerJust.VdTextVerCenter;
+        public double TextDist { get; set; }
+        public int DimAdec { get; set; }
+        public VectorDraw.Geometry.AUnits.AUnitType DimAunit { get; set; } = VectorDraw.Geometry.AUnits.AUnitType.DU_Degrees;
         public override string ToString() { return Name; }
     }
 

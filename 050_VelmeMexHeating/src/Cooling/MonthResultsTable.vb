@@ -118,7 +118,7 @@ Public Class MonthResultsTable
     End Function
 
     Public Function Tabulate() As String
-        Return Components.Select(Function(c) c.ToResultRow()).Tabulated()
+        Return Components.Select(Function(c) c.ToResultRow(Units.Power.Watt)).Tabulated()
     End Function
 
     ''' <summary>

@@ -128,7 +128,7 @@ Namespace Elements
         ''' <summary>
         ''' "-" when there is no room or the room belongs to no flat.
         ''' </summary>
-        Public ReadOnly Property FlatName As String Implements ICountable.FlatName
+        Public ReadOnly Property FlatName As String
             Get
                 Return If (Me.Room IsNot Nothing AndAlso Me.Room.ArchRoom.Flat IsNot Nothing, Me.Room.ArchRoom.Flat.Name, "-")
             End Get

@@ -2111,7 +2111,7 @@ Public Class FloorHeatingTool
         Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit, PipeRouteName, DefaultSystem.TubeModel)
         Pipeline.ModelSizing = Piping.Elements.Sizing.ByUser
         ' Route and circuit are added in the same command, so one undo removes both.
-        c.Add(Undo.UndoableChange.AddToList(Pipeline, _Project.PipeRoutes))
+        c.Add(Undo.UndoableChange.AddToList(Pipeline, CType(_Project.PipeRoutes, IList)))
 
         Dim ReorderedPLine = GetReorderPolylineVertexes(entryPoint, polyline)
 
@@ -2183,7 +2183,7 @@ Public Class FloorHeatingTool
         Dim PipeRouteName As String = "UF" & labler.GetNumberPartOfName(Name)
         Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit, PipeRouteName, DefaultSystem.TubeModel)
         Pipeline.ModelSizing = Piping.Elements.Sizing.ByUser
-        c.Add(Undo.UndoableChange.AddToList(Pipeline, _Project.PipeRoutes))
+        c.Add(Undo.UndoableChange.AddToList(Pipeline, CType(_Project.PipeRoutes, IList)))
 
         Dim Room As Room = _Project.GetRoom(_Room)
         ' With no slab under the path, the circuit sits 0.05 base units below floor level,

@@ -39,9 +39,9 @@ Namespace Tools
             ElseIf TypeOf e Is UFHSlab Then
                 Return UFHDrySlabTool.GetMovePreview(New Document(vd.BaseControl), MouseDownPoint, CurrentPoint, TryCast(e, UFHSlab))
             ElseIf TypeOf e Is Piping.Elements.Manifold Then
-                Return New Piping.Tools.ManifoldTool().GetMovePreview(vd, MouseDownPoint, CurrentPoint, TryCast(e, Piping.Elements.Manifold))
+                Return Piping.Tools.ManifoldTool.GetMovePreview(vd, MouseDownPoint, CurrentPoint, TryCast(e, Piping.Elements.Manifold))
             ElseIf TypeOf e Is Piping.Elements.Pump Then
-                Return New Piping.Tools.PumpTool().GetMovePreview(vd, New Document(vd.BaseControl), MouseDownPoint, CurrentPoint, TryCast(e, Piping.Elements.Pump))
+                Return Piping.Tools.PumpTool.GetMovePreview(vd, New Document(vd.BaseControl), MouseDownPoint, CurrentPoint, TryCast(e, Piping.Elements.Pump))
             ElseIf TypeOf e Is Heating.Elements.ConnectionPipe Then
                 Dim editor As New ConnectionPipeEditor(New PipeTool())
                 Return editor.GetMovePreview(vd, MouseDownPoint, CurrentPoint, TryCast(e, Piping.Elements.ConnectionPipe))

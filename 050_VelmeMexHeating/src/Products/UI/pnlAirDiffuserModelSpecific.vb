@@ -140,10 +140,10 @@ Partial Public Class pnlAirDiffuserModelSpecific
                 lTi = layout.ValueLists.Add("SoundLevelPrefixes")
                 ' Only Equal, Greater and Less get an entry, shown as "=", ">" and "<"; any other
                 ' value of the enum is left out of the list.
-                For Each item As VelmeMex.Products.SoundLevelPrefix In Enumeration.GetAllEnumValues(VelmeMex.Products.SoundLevelPrefix.Equal)
-                    If item = VelmeMex.Products.SoundLevelPrefix.Equal Then lTi.ValueListItems.Add(item, "=")
-                    If item = VelmeMex.Products.SoundLevelPrefix.Greater Then lTi.ValueListItems.Add(item, ">")
-                    If item = VelmeMex.Products.SoundLevelPrefix.Less Then lTi.ValueListItems.Add(item, "<")
+                For Each item As VelmeMex.Products.SoundLevelPrefix In Enumeration.GetAllEnumValues(VelmeMex.Products.SoundLevelPrefix.Εqual)
+                    If item = VelmeMex.Products.SoundLevelPrefix.Εqual Then lTi.ValueListItems.Add(item, "=")
+                    If item = VelmeMex.Products.SoundLevelPrefix.GreaterThan Then lTi.ValueListItems.Add(item, ">")
+                    If item = VelmeMex.Products.SoundLevelPrefix.LessThan Then lTi.ValueListItems.Add(item, "<")
                 Next
             End If
             ' The drop-down is attached only when the layout has this column.
@@ -384,7 +384,7 @@ Partial Public Class pnlAirDiffuserModelSpecific
         UpdateGraph()
     End Sub
 
-    Sub Update() Implements IModelSpecificPanel.Update
+    Sub UpdateControls() Implements IModelSpecificPanel.Update
         ' Does nothing until a table is set. _currentModel must then be set too, since both grids
         ' read it.
         If _currentTable IsNot Nothing Then

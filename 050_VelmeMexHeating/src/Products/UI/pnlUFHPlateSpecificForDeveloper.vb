@@ -125,7 +125,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         End Get
     End Property
 
-    Public Sub Update()
+    Public Sub Update() Implements IModelSpecificPanel.Update
         ' A current model is required here; _currentPath may be Nothing.
         GridEntryPoints.Text = String.Format("EntryPoints ({0})", _currentModel.EntryPoints.Count)
         GridJunctions.Text = String.Format("Junctions ({0})", _currentModel.Junctions.Count)

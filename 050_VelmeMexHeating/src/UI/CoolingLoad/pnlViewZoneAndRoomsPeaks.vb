@@ -103,7 +103,7 @@ Public Class pnlViewZoneAndRoomsPeaks
         Return Me
     End Function
 
-    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As Keys)
+    Public Sub ProcessKeyStroke(ByVal lAlt As Boolean, ByVal lCtrl As Boolean, ByVal lShift As Boolean, ByVal KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
 
     End Sub
 

@@ -161,7 +161,7 @@ Namespace Products.Heating.Sketches
                 ' For split heat pumps, each port arrow is moved by the body's matrix before it is
                 ' added. Transformby changes the figure in place, so it must run before Add.
                 If m.HeatPumpTable.HeatPumpType = HeatPumpTypes.Split Then
-                    Dim l As List(Of vdFigure) = m.ConnectionPortRefrigerantIn.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow)
+                    Dim l As List(Of vdFigure) = m.ConnectionPortWaterInlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow)
                     l.ForEach(Sub(f)
                                   f.Transformby(mt)
                                   vd.ActiveDocument.Model.Entities.Add(f)
@@ -172,7 +172,7 @@ Namespace Products.Heating.Sketches
                                   vd.ActiveDocument.Model.Entities.Add(f)
                               End Sub)
                 Else
-                    m.ConnectionPortRefrigerantIn.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                    m.ConnectionPortWaterInlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                     m.ConnectionPortWaterOutlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 End If
             ElseIf TypeOf Model Is GasBoilerModel Then
@@ -183,7 +183,7 @@ Namespace Products.Heating.Sketches
             ElseIf TypeOf Model Is HeatBoilerModel Then
                 Dim m As HeatBoilerModel = Model
                 m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
-                m.ConnectionPortFuelOilIn.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.ConnectionPortWaterInlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionPortWaterOutlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is DHWBoilerModel Then
                 Dim m As DHWBoilerModel = Model
