@@ -30,7 +30,7 @@ namespace ElectricalDesignTestBed
                 // after OpenProject failed to produce one.
                 if (project == null)
                 {
-                    mainForm.ClickRibbonButton("NewProjectTool");
+                    mainForm.ClickRibbonButton("NewProject");
                     project = mainForm.Project;
                 }
                 return project as ElectricalProject;
@@ -69,7 +69,7 @@ namespace ElectricalDesignTestBed
             // available to it.
             License.InitMock("Greek", "ElectricalDesign", "Pro", 9999, "", "photovoltaicparkdesigner,3dmodeler,NetMeteringFloorPlanDesigner");
             mainForm = new frmProjectMain();
-            mainForm.ClickRibbonButton("NewProjectTool");
+            mainForm.ClickRibbonButton("NewProject");
             project = mainForm.Project;
         }
         #endregion

@@ -9,6 +9,11 @@ namespace VelmeMex.Physics
     public class Psychrometry
     {
         /// <summary>
+        /// Latent heat of vaporisation of water at 0 °C in kJ/kg, the value Enthalpy uses.
+        /// </summary>
+        public const double H_LatentHeatOfWater = 2501d;
+
+        /// <summary>
         /// Πίεση στη στάθμη της θάλασσας.
         /// </summary>
         public static double p0 => BarometricPressure(0);

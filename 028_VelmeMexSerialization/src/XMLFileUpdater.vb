@@ -61,6 +61,15 @@ Public MustInherit Class XMLFileUpdater
     Protected Shared Sub RemoveNode(node As System.Xml.XmlNode)
         If node IsNot Nothing AndAlso node.ParentNode IsNot Nothing Then node.ParentNode.RemoveChild(node)
     End Sub
+
+    ''' <summary>
+    ''' Sets the text of the node that xpath selects under node to value. Nothing happens when
+    ''' there is no such node.
+    ''' </summary>
+    Protected Shared Sub SetPropertyValue(node As System.Xml.XmlNode, xpath As String, value As String)
+        Dim found As System.Xml.XmlNode = If(node Is Nothing, Nothing, node.SelectSingleNode(xpath))
+        If found IsNot Nothing Then found.InnerText = value
+    End Sub
 #End Region
 
 End Class

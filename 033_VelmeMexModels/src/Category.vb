@@ -130,6 +130,17 @@ Public Class Category
         Return theList
     End Function
 
+    ''' <summary>
+    ''' Whether category may be placed among this one's sub-categories: not this one itself, not one of this
+    ''' one's parents (a category cannot go below itself or below its own sub-categories, which would
+    ''' make a loop), and not one that is already directly below this one.
+    ''' </summary>
+    Public Function CanAddCategory(category As Category) As Boolean
+        If category Is Nothing OrElse category Is Me Then Return False
+        If GetParentCategoriesTopBottom(False).Contains(category) Then Return False
+        Return Not _SubCategories.Contains(category)
+    End Function
+
     Public Overrides Function ToString() As String
         Return Name
     End Function

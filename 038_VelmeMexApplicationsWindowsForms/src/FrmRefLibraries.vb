@@ -100,7 +100,7 @@ Public Class frmRefLibraries
 
 			Case GetType(Heating.Libraries.UI.pnlLibFloorHeatingSystems).Name
 				' Floor heating systems open in library mode here.
-				Return New Heating.Libraries.UI.pnlLibFloorHeatingSystems(Heating.Libraries.UI.pnlLibFloorHeatingSystems.Modes.Library)
+				Return New Heating.Libraries.UI.pnlLibFloorHeatingSystems(Heating.Libraries.UI.pnlLibFloorHeatingSystems.Modes.Normal)
 
 			Case GetType(WeatherFiles.UI.pnlLibWeatherFiles).Name
 				Return New WeatherFiles.UI.pnlLibWeatherFiles

@@ -49,7 +49,7 @@ Partial Public Class HeatingProject
             If floor Is Nothing And flat Is Nothing Then
                 Return _Rooms
             Else
-                Return _Rooms.GetItems(Function(item, value) (flat Is Nothing OrElse flat.GetRooms().Contains(item.ArchRoom)) AndAlso (floor Is Nothing OrElse item.ArchRoom.Floor Is floor), "", System.ComponentModel.ListSortDirection.Ascending)
+                Return _Rooms.GetItems(Function(item) (flat Is Nothing OrElse flat.GetRooms().Contains(item.ArchRoom)) AndAlso (floor Is Nothing OrElse item.ArchRoom.Floor Is floor), "", System.ComponentModel.ListSortDirection.Ascending)
             End If
         End Get
     End Property

@@ -199,7 +199,7 @@ Partial Public Class HeatingProject
     End Function
     ReadOnly Property ReferenceMonth As Integer Implements VelmeMex.Climatisation.IProjectWithWeatherData.ReferenceMonth
         Get
-            Return _ReferenceMonth
+            Return CoolingSettings.SimulationPeriodReferenceMonth
         End Get
     End Property
 

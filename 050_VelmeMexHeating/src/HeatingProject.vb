@@ -149,7 +149,7 @@ Partial Class HeatingProject
       ' Indexes the first flexible duct table and its first model, so both must exist here. This
       ' step therefore runs after EnsureAtLeastOneDefaultTableForEachProductCategory.
       Dim alDuctPipeModel As PipeModel = DirectCast(FlexibleDucts(0).Models(0), PipeModel)
-      Dim pipingSystem = New PipingSystem(PipingSystem.Types.Flexible_Aluminum_Duct) With {
+      Dim pipingSystem = New PipingSystem(VelmeMex.Piping.PipingSystem.Types.FlexibleAirDuct) With {
         .PipeModel = alDuctPipeModel,
         .HasXLFittings = False,
         .Name = "Αεραγωγός από Σπιράλ αλουμινίου"

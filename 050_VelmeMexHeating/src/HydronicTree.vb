@@ -214,7 +214,7 @@ Public Class HydronicTree
 	End Function
 	Protected Overrides Sub DrawNode_Recursive(ByVal n As TreeNode(Of HydronicTree.NodeData), ByVal depth As Integer, ByVal xOffset As Double,
 											   Optional ByVal fluidType As Piping.Elements.PipeRunningFluid = Nothing)
-		Debug.Print($"  DrawNode_Recursive({n.Payload.Element?.Name}, {depth:N0}, {xOffset:N0})")
+		System.Diagnostics.Debug.Print($"  DrawNode_Recursive({n.Payload.Element?.Name}, {depth:N0}, {xOffset:N0})")
 		Call DrawTreeDebugPrintList.Add($"  DrawNode_Recursive({n.Payload.Element?.Name}, {depth:N0}, {xOffset:N0})")
 		' Layout state is reset on every call so that repeated drawing does not accumulate
 		' boxes or figures.
@@ -533,7 +533,7 @@ Public Class HydronicTree
 	End Function
 	Public Overrides ReadOnly Property Domain As VelmeMex.Products.Domain
 		Get
-			Return VelmeMex.Products.Domain.DomainHeating
+			Return VelmeMex.Products.Domain.Heating
 		End Get
 	End Property
 #End Region

@@ -21,7 +21,7 @@ Public Class IFCImporter
         Dim properties_group = document.Project.PropertiesGroup.FindName("VelmeMex project properties")
         Dim serialized_project = properties_group.Properties.FindName("VelmeMex heating settings").PropValue.ToString()
 
-        Dim str = DecompressFromBase64(serialized_project)
+        Dim str = Compression.DecompressFromBase64(serialized_project)
         Dim tmp_file = IO.Path.GetTempFileName()
         ' UTF-8 with a byte-order mark, so the temporary XML file declares its encoding to the
         ' deserializer that reads it back.

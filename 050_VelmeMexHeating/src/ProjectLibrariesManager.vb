@@ -5,7 +5,7 @@ Imports VelmeMex.TSystem.ComponentModel
 ''' recording each move as an undoable change.
 ''' </summary>
 Public Class ProjectLibrariesManager
-    Inherits Products.ProjectLibrariesManager
+    Inherits VelmeMex.Products.ProjectLibrariesManager
 
 
     Dim _project As HeatingProject

@@ -626,7 +626,7 @@ Public Class Room
             ' Only the FromUser mode reads the room's own ZD; every other mode derives it from
             ' the D factor.
             Select Case Me.Heating.DIN4701.ZD_CalculationMode
-                Case DIN4701Settings.ZDCalculationModes.FromUser
+                Case DIN4701Settings.ZDCalculationModes.ByUser
                     Return Me.DIN4701_ZD_User
                 Case Else
                     Return Me.DIN4701_ZD_calculated

@@ -7,3 +7,13 @@ Public Enum ETYPE
     Length = VelmeMex.Units.Length.meter
     Energy = VelmeMex.Units.Energy.kWh
 End Enum
+
+''' <summary>
+''' The unit codes (see Units) the one-pipe settings' TDoubleU values are built with.
+''' </summary>
+Public Enum UnitType
+    ''' <summary>Water pressure drop, in m of water column.</summary>
+    UT_PRESSDROP = VelmeMex.Units.WaterPressureDrop.mWS
+    ''' <summary>Temperature difference, in K (°C).</summary>
+    UT_DIFFTEMP = VelmeMex.Units.TemperatureDifference.CelsiusDegrees
+End Enum

@@ -854,6 +854,16 @@ Public Class PipingSystem
     End Property
 
     ''' <summary>
+    ''' True for a flexible (spiral aluminium) air duct system, read from SystemType alone, so it
+    ''' needs no PipeModel.
+    ''' </summary>
+    Public ReadOnly Property IsFlexibleAluminiumDuctType As Boolean
+        Get
+            Return Me.SystemType = Types.FlexibleAirDuct
+        End Get
+    End Property
+
+    ''' <summary>
     ''' PipeModel must be set before this is read.
     ''' </summary>
     Public ReadOnly Property PipeTable As Products.PipeTable

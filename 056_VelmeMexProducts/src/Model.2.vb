@@ -334,6 +334,12 @@ Public Enum Categories
     ''' <summary>The tubes of underfloor heating.</summary>
     Tubes = PERT_Pipe
     HeatingPipes = PERT_Pipe
+
+    ''' <summary>
+    ''' A product that belongs to no catalogue category. It has no library of its own, so no
+    ''' default table is set up for it. Zero, so it is also what an unset Categories holds.
+    ''' </summary>
+    Other = 0
 End Enum
 
 Namespace Pricing

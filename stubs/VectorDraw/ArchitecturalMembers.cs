@@ -681,6 +681,9 @@ namespace vdIFC
 
     public class vdIFCPropertiesGroup : List<vdIFCProperties>
     {
+        /// <summary>The property set with exactly this name, or null.</summary>
+        public vdIFCProperties FindName(string name) { return this.FirstOrDefault(x => x.Name == name); }
+
         /// <summary>Adds a property set with this name, or returns the one already there.</summary>
         public vdIFCProperties Add(string name)
         {

@@ -197,5 +197,10 @@ namespace VectorDraw.Professional.Dialogs
             StandInDialog.NotAvailable("Line types");
             return new GetLineTypeDialog { finalSelected = current };
         }
+        /// <summary>The form with the engine's extra list switch; the stand-in shows no list, so it opens as the form above.</summary>
+        public static GetLineTypeDialog Show(vdDocument doc, object owner, string current, bool listOption)
+        {
+            return Show(doc, owner, current);
+        }
     }
 }

@@ -14,6 +14,11 @@ Namespace Snaps
       IfNoPointSnaps_ReturnUnsnappedPoint
         ''' <summary>The standard option: with no point snap the point is returned as it is.</summary>
         Standard = IfNoPointSnaps_ReturnUnsnappedPoint
+        ''' <summary>
+        ''' With no point snap the point is returned with X and Y rounded to the building's snap
+        ''' grid step (SnapSettings.GridStep), so free points land on round values.
+        ''' </summary>
+        RoundResults = 2
     End Enum
 
     ''' <summary>
@@ -403,7 +408,18 @@ Namespace Snaps
         If snap IsNot Nothing Then Return snap
       Next
       If Me.snapperOptions = Options.IfNoPointSnaps_ReturnUnsnappedPoint Then Return unsnappedPoint
+      If Me.snapperOptions = Options.RoundResults Then Return RoundToSnapStep(unsnappedPoint)
       Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' A copy of the point with X and Y rounded to the nearest multiple of the building's snap grid
+    ''' step; Z is kept. A zero or negative step leaves the point as it is.
+    ''' </summary>
+    Private Function RoundToSnapStep(p As Point) As Point
+      Dim stepLength As Double = building.SnapSettings.GridStep
+      If p Is Nothing OrElse stepLength <= 0 Then Return p
+      Return New Point(System.Math.Round(p.X / stepLength) * stepLength, System.Math.Round(p.Y / stepLength) * stepLength, p.Z)
     End Function
 
     ''' <summary>

@@ -1174,6 +1174,19 @@ Public Class CommonSketches
         InsulationWithCladding = Faces
         Style3 = HatchedPolylines
         Drawing = HatchedPolylines
+        ''' <summary>
+        ''' More names the heating products use: shaded, surface, detailed-flat, multicolour and
+        ''' sloping-blade caps are drawn as faces; the wire-frame caps of top and floor as bare
+        ''' outlines; the remaining render modes' caps as hatched polylines.
+        ''' </summary>
+        Top = Faces
+        TopAndFloor = EmptyPolylines
+        Kapakizm = Faces
+        EksenKofteAsma = EmptyPolylines
+        OzKanat = HatchedPolylines
+        DetailedFlat = Faces
+        MultiColor = Faces
+        upslope_and_downslope = Faces
     End Enum
 
     Public Shared Function GetTruncatedConeFigures(doc As vdDocument, diameter1 As Double, diameter2 As Double, height As Double, Color As System.Drawing.Color, resolution As Integer, m As Matrix) As List(Of vdFigure)

@@ -17,8 +17,9 @@ Namespace Tests
         End Sub
 
         ''' <summary>
-        ''' Sets the application going once, with the cable library and the new-project template the
-        ''' program reads beside it; each is made by the program's own classes when missing.
+        ''' Sets the application going once, with the products manager the program sets; the
+        ''' program's data folder (libraries, new-project template) is copied beside the tests, and
+        ''' a library missing there is made by the program's own classes.
         ''' </summary>
         Public Shared Sub EnsureCurrent()
             Dim app As VelmeMex.Applications.Application = Nothing
@@ -30,6 +31,7 @@ Namespace Tests
                 License.InitMock("English", "ElectricalDesign", "Pro")
                 SetInstance(New ElectricalTestApplication())
                 Current.Initialize()
+                VelmeMex.Products.Manager.SetInstance(New Products.ManagerElectrical(Current.Language))
             End If
             Dim cablesFile = Current.Folders.StartupPath("libraries", "cables.lib")
             If Not IO.File.Exists(cablesFile) Then WriteCableLibrary(cablesFile)
@@ -86,12 +88,6 @@ Namespace Tests
             lib1.SaveAs(fileName)
         End Sub
 
-        ''' <summary>The new-project template, written when missing.</summary>
-        Public Shared Function EnsureTemplate() As String
-            If Not IO.File.Exists(Current.ProjectTemplateFile) Then WriteTemplate(Current.ProjectTemplateFile)
-            Return Current.ProjectTemplateFile
-        End Function
-
         ''' <summary>
         ''' The cable library in its plainest form: one rated voltage holding the types the
         ''' groupings ask for by ID, each with a cable of every size the IEC 60502 table of the code
@@ -121,18 +117,6 @@ Namespace Tests
             lib1.SaveAs(fileName)
         End Sub
 
-        ''' <summary>
-        ''' The new-project template: an empty project with one low-voltage distribution board under
-        ''' the supply node, saved by the program's serializer.
-        ''' </summary>
-        Public Shared Sub WriteTemplate(fileName As String)
-            Dim project As New ElectricalProject()
-            project.Name = "New project"
-            project.PPCNode.SubNodes.Add(New Pinakas(project.ElectricalSettings, "Supply cable", Nothing, "Main distribution board", NodeTypeID.LowVoltage) With {.ShortName = "DB1"})
-            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(fileName))
-            VelmeMex.Serialization.XMLSerializer.SerializeToXml(fileName, project)
-        End Sub
-
         Public Overrides ReadOnly Property ProductUrl As String = ""
         Public Overrides ReadOnly Property MyDocumentsProjectsSubfolder As String = "ElectricalTests"
         Public Overrides ReadOnly Property ProjectSchemaVersion As System.Version = New System.Version("1.0.1.5")
@@ -154,8 +138,48 @@ Namespace Tests
     ''' </summary>
     <TestClass()> Partial Public Class ElectricalJobs
 
+        ' The jobs that build a project carry a timeout: a message box the code shows on a fault
+        ' (a missing library, a failed upgrade) would otherwise wait for a click under Xvfb.
         <TestInitialize()> Public Sub Init()
             ElectricalTestApplication.EnsureCurrent()
+        End Sub
+
+        <TestMethod(), Timeout(120000)> Public Sub NewProjectTakesTheChosenStandard()
+            Dim project As New ElectricalProject("Job E2", ElectricalStandard.IEC60364, "")
+            Assert.AreEqual(ElectricalStandard.IEC60364, project.ElectricalSettings.Standard)
+            Assert.AreEqual("Job E2", project.Name)
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Assert.AreEqual(ElectricalStandard.IEC60364, board.IncomerCircuit.Cable.Grouping.Standard)
+        End Sub
+
+        <TestMethod(), Timeout(120000)> Public Sub SavedProjectOpensBack()
+            Dim project As New ElectricalProject("Job E4", ElectricalStandard.IEC60364, "")
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+            Assert.AreEqual(VelmeMex.Projects.Project.SaveProjectResult.OK, project.Save(file))
+            project.Unlock()
+            Dim result As VelmeMex.Projects.Project.OpenProjectResult
+            Dim opened As New ElectricalProject(file, result)
+            opened.Unlock()
+            IO.File.Delete(file)
+            Assert.AreEqual(VelmeMex.Projects.Project.OpenProjectResult.OK, result)
+            Assert.AreEqual("Job E4", opened.Name)
+            Assert.AreEqual(project.PPCNode.GetSubPinakesRecursive().Count, opened.PPCNode.GetSubPinakesRecursive().Count)
+            Assert.AreEqual(project.PPCNode.GetSubPinakesRecursive()(0).ShortName, opened.PPCNode.GetSubPinakesRecursive()(0).ShortName)
+        End Sub
+
+        <TestMethod(), Timeout(120000)> Public Sub CircuitCableSizedWithVoltageDropIEC60364()
+            Dim project As New ElectricalProject("Job E25", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Load.kW = 3
+            circuit.Cable.Length = 30
+            circuit.Cable.CalculateCable(False)
+            Dim cable = circuit.Cable
+            Assert.IsNotNull(cable.libCable, "no cable found")
+            Assert.AreEqual(ElectricalStandard.IEC60364, cable.Grouping.Standard)
+            Assert.IsTrue(cable.Iz >= cable.Ib, $"Iz {cable.Iz} < Ib {cable.Ib}")
+            Assert.IsTrue(cable.DU > 0 AndAlso cable.DU <= cable.DUmax, $"ΔU {cable.DU}")
         End Sub
 
         <TestMethod()> Public Sub TrippingTimeReadFromTheCurve()

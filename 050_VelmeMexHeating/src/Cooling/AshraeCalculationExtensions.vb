@@ -678,8 +678,8 @@ Namespace Cooling
                               )
             Dim PeakLoadInDisplUnits As Double = UnitConverter.ConvertPower(peakLoad, nUnitP, Units.Power.kW)
             Dim key As Component.Key = If(loadtype = CoolingLoadType.SpaceLoad,
-                                          Component.Key.CL_TOTAL_SPACE,
-                                          Component.Key.CL_TOTAL_LOAD
+                                          Component.Key.CL_TOTAL2_SENSIBLE,
+                                          Component.Key.CL_TOTAL4_COIL
                                            )
 
             Dim result As New TList(Of HourlyComponentTableRow)

@@ -291,7 +291,7 @@ Public MustInherit Class AirTerminal
     Public Overrides Sub UpdateGeometry(Optional Args As Object = Nothing)
         _PipeLinks.Clear()
         For Each spigot In ConnectionSpigots
-            Dim accessories = If(spigot.Direction = ModelConnection.Directions.Inlet, InletAccessories, OutletAccessories)
+            Dim accessories = If(spigot.FlowDirection = ModelConnection.Directions.Inlet, InletAccessories, OutletAccessories)
             Dim pipe = ConnectedPipes.FirstOrDefault(Function(p) p.FromElementConnectionPortName = spigot.Name OrElse p.ToElementConnectionPortName = spigot.Name)
             _PipeLinks.Add(New PipeLink(Me, spigot, accessories, pipe))
         Next

@@ -397,6 +397,19 @@ Public Class DHWBoiler
         End Get
     End Property
 
+    ''' <summary>
+    ''' Die mindestens erforderliche Heizleistung [W]: the output that heats the stored volume m by
+    ''' sigma_DHW within the heating time Dt [min] at the boiler's Efficiency, as in
+    ''' Gwc_HeatingTime. Example: m = 200 l, sigma_DHW = 30, Dt = 120, Efficiency = 0.9 give
+    ''' about 3880 W. A zero Dt or Efficiency gives 0.
+    ''' </summary>
+    Public ReadOnly Property Qmin() As Double
+        Get
+            If Me.Dt <= 0 OrElse Me.Efficiency <= 0 Then Return 0
+            Return (Me.m * 4190 * Me.sigma_DHW) / (Me.Dt * 60 * Me.Efficiency)
+        End Get
+    End Property
+
 #End Region
 
     Public Function Validate() As ValidationResultGroup Implements IValidatableObject.Validate

@@ -388,7 +388,7 @@ Namespace Elements
 
                 'The Transform matrix from Sketch to Local (vertical sketch)
 
-                Dim TransformationMatrix As VectorDraw.Geometry.Matrix = GetTransformationMatrixFromRotation(Vector1, ReferenceLine.ToVdVector, PointIndoor.TogPoint)
+                Dim TransformationMatrix As VectorDraw.Geometry.Matrix = MatrixUtil.GetTransformationMatrixFromRotation(Vector1, ReferenceLine.ToVdVector, PointIndoor.TogPoint)
                 Return TransformationMatrix
             End Get
         End Property

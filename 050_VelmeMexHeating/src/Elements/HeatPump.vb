@@ -316,9 +316,9 @@ Namespace Elements
                 Dim outdoorPortInletOnModel As ConnectionPort = Nothing
                 Select Case Model.HeatPumpTable.HeatPumpType
                     Case HeatPumpTypes.Monobloc
-                        outdoorPortInletOnModel = Model(Nothing).GetNewTransformed(Me.ElementMatrixOutdoorUnit)
+                        outdoorPortInletOnModel = Model.ConnectionPortWaterInlet(Nothing).GetNewTransformed(Me.ElementMatrixOutdoorUnit)
                     Case Else 'HeatPumpTypes.split
-                        outdoorPortInletOnModel = Model(Nothing).GetNewTransformed(Me.ElementMatrixIndoorUnit)
+                        outdoorPortInletOnModel = Model.ConnectionPortWaterInlet(Nothing).GetNewTransformed(Me.ElementMatrixIndoorUnit)
                 End Select
                 ' This returns Nothing when the model supplies no port.
                 If outdoorPortInletOnModel Is Nothing Then Return Nothing
@@ -416,7 +416,7 @@ Namespace Elements
         End Property
         Public Property IndoorLegendTextHeight() As Double
             Get
-                Return DirectCast(Me._IndoorLegendTextHeight.Value, Double)
+                Return CType(Me._IndoorLegendTextHeight.Value, Double)
             End Get
             Set(ByVal value As Double)
                 Me._IndoorLegendTextHeight.Value = value

@@ -20,7 +20,7 @@ Namespace Elements
             Get
                 Return {
                     NameOf(PipeRoute.Name), NameOf(PipeRoute.RouteType), NameOf(PipeRoute.Node1Name), NameOf(PipeRoute.Node2Name),
-                    NameOf(PipeRoute.Length), NameOf(ModelTable) & "." & NameOf(Piping.Products.ModelTable.ManufacturerName), NameOf(ModelTable) & "." & NameOf(Piping.Products.ModelTable.CategoryName), NameOf(ModelTable) & "." & NameOf(Piping.Products.ModelTable.Name), NameOf(Model) & "." & NameOf(Piping.Products.Model.Name), NameOf(PipeRoute.ModelSizing),
+                    NameOf(PipeRoute.Length), NameOf(ModelTable) & "." & NameOf(VelmeMex.Products.ModelTable.ManufacturerName), NameOf(ModelTable) & "." & NameOf(VelmeMex.Products.ModelTable.CategoryName), NameOf(ModelTable) & "." & NameOf(VelmeMex.Products.ModelTable.Name), NameOf(Model) & "." & NameOf(VelmeMex.Products.Model.Name), NameOf(PipeRoute.ModelSizing),
                     NameOf(PipeRoute.GModeManually), NameOf(PipeRoute.G), NameOf(PipeRoute.Dmin), "V", NameOf(PipeRoute.Vmax), "R", NameOf(PipeRoute.Rmax),
                     "Fittings_Zeta", "Extra_Zeta", NameOf(PipeRoute.Extra_kv),
             NameOf(PipeRoute.TubeR), NameOf(PipeRoute.Z1), NameOf(PipeRoute.Z2), NameOf(PipeRoute.Z3_FO), NameOf(PipeRoute.PD_FO),
@@ -33,7 +33,7 @@ Namespace Elements
                 Dim dict = WindowsForms.Infragistics.Grids.GetGridGroupColorDictionary
                 Dim lst As New List(Of VelmeMex.TSystem.Triple(Of String, String(), Drawing.Color))
                 lst.Add(New VelmeMex.TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupBasicData", {
-                    NameOf(PipeRoute.Name), NameOf(PipeRoute.Node1Name), NameOf(PipeRoute.Node2Name), NameOf(PipeRoute.Length), NameOf(ModelTable) & "." & NameOf(Piping.Products.ModelTable.Name), NameOf(Model) & "." & NameOf(Piping.Products.Model.Name), NameOf(PipeRoute.ModelSizing)
+                    NameOf(PipeRoute.Name), NameOf(PipeRoute.Node1Name), NameOf(PipeRoute.Node2Name), NameOf(PipeRoute.Length), NameOf(ModelTable) & "." & NameOf(VelmeMex.Products.ModelTable.Name), NameOf(Model) & "." & NameOf(VelmeMex.Products.Model.Name), NameOf(PipeRoute.ModelSizing)
                 }, dict("GridGroupBasicData")
                 ))
                 lst.Add(New VelmeMex.TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupHydraulicSolution", {

@@ -410,7 +410,7 @@ Namespace Elements
                                 Dim ls As New Line(New Vertex(vertexBefore), New Vertex(vertexAfter))
                                 Dim intersects As List(Of Point) = croppedPline.IntersectionPoints(ls)
                                 If intersects.Count > 0 Then
-                                    vertex = New Vertex(vertexBefore.GetClosest(intersects))
+                                    vertex = New Vertex(CType(vertexBefore, Point).GetClosest(intersects))
                                     croppedPart.VertexesEditable.Add(vertex)
                                 End If
                             End If

@@ -847,7 +847,7 @@ Namespace Elements
                 If FloorHeattingSettings Is Nothing OrElse FloorHeatingSystem Is Nothing Then
                     Return Units.ConvertFromBaseUnit(0.05, _ConnectionPipeLengthUnit)
                 End If
-                Return FloorHeattingSettings(FloorHeatingSystem.TubeModel)
+                Return FloorHeattingSettings.PlineRadius(FloorHeatingSystem.TubeModel)
             End Get
         End Property
 

@@ -349,7 +349,7 @@ Public Class FloorHeatingCover
     ''' Unit-aware value of kind uThermalResistance with default 0, bounded by the NO_MIN_VALUE and
     ''' NO_MAX_VALUE constants.
     ''' </summary>
-    Private _Rb As VelmeMex.DataTypes.TDoubleU = New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.Categories.ThermalResistance, "Rλb", "N3", VelmeMex.DataTypes.TDoubleU.NO_MIN_VALUE, VelmeMex.DataTypes.TDoubleU.NO_MAX_VALUE, 1)
+    Private _Rb As VelmeMex.DataTypes.TDoubleU = New VelmeMex.DataTypes.TDoubleU(0, VelmeMex.Units.Categories.ThermalResistance, "Rλb", "N3", Decimal.MinValue, Decimal.MaxValue, 1)
 
     ''' <summary>
     ''' Field initializers run in declaration order before the constructor body, so when Me is
@@ -357,7 +357,7 @@ Public Class FloorHeatingCover
     ''' constructor are not yet assigned. A field declared after this one would still be Nothing at
     ''' that point.
     ''' </summary>
-    Private _NameSchema As VelmeMex.DataTypes.SchemaInfo = VelmeMex.DataTypes.SchemaInfo.GetSchemaInfo(Me, mVisible:=False, Category:=VelmeMex.DataTypes.SchemaInfo.Categories.Cat_General)
+    Private _NameSchema As VelmeMex.DataTypes.SchemaInfo = VelmeMex.DataTypes.SchemaInfo.GetSchemaInfo(Me, Category:="Cat_General")
 
 End Class ' FloorHeatingCover
 

@@ -728,7 +728,7 @@ Namespace Libraries
             Dim PointVertical = New Geometry.Point(0, _currentQh)
             Dim PointHorizontal = New Geometry.Point(D_THITA_H, 0)
             mChart.AddMark(PointNewT, 1, Color.Green, Drawings.Constants.LineTypes.DASHDOT2, 0, Drawings.Charts.Element.FillPatterns.Solid, Color.Green)
-            Dim PointWithAxisProjectionBolder = New Drawings.Charts.PointWithAxisProjection(mChart, PointNewT, 1, False, "xxx", Color.Green, Drawings.Charts.PointWithAxisProjection.PointShapes.X, Drawings.Constants.LineTypes.SOLID, 0, Drawings.Charts.Element.FillPatterns.Solid)
+            Dim PointWithAxisProjectionBolder = New Drawings.Charts.PointWithAxisProjection(mChart, PointNewT, 1, False, "xxx", Color.Green, Drawings.Charts.PointWithAxisProjection.PointShapes.Ex, Drawings.Constants.LineTypes.SOLID, 0, Drawings.Charts.Element.FillPatterns.Solid)
             mChart.Elements.Add(PointWithAxisProjectionBolder)
             mChart.Elements.Add(New Drawings.Charts.Text(mChart, PointVertical, String.Format("qH={0:N1} W/m²", _currentQh), 2, System.Drawing.Color.Green, VdConstHorJust.VdTextHorLeft, CType(8, VdConstVerJust)))
             mChart.Elements.Add(New Drawings.Charts.Text(mChart, PointHorizontal, String.Format("{0:N1} °C", D_THITA_H), 2, System.Drawing.Color.Green, VdConstHorJust.VdTextHorLeft, CType(8, VdConstVerJust)))

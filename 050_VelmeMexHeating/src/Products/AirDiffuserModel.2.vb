@@ -997,9 +997,9 @@ Namespace Products
             '1.create bladeprofile
             Dim oHalfLength As Double = Length / 2
             Dim lx, alfa As Double
-            alfa = Angle.DToR(8, False)
+            alfa = Geometry.Angle.DToR(8, False)
             ' alfa sets the angular width of one blade and lx the step between blades.
-            lx = Angle.DToR(10, False)
+            lx = Geometry.Angle.DToR(10, False)
 
             Dim pt1 As Point = Center.PolarRight(0.2 * oHalfLength)
             Dim pt2 As Point = Center.PolarRight(0.9 * oHalfLength)

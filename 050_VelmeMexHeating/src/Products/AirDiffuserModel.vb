@@ -302,7 +302,7 @@ Namespace Products
                 Dim l As New List(Of TSystem.Triple(Of String, String(), Color))
                 ' The model group is built the same way for every face shape; only the dimension
                 ' and plenum groups below depend on the settings.
-                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupModels", New String() {NameOf(Product.Name), "CatalogueNo", NameOf(Product.ProductDataSheet), "UNBOUND_PDFButton", "UNBOUND_GSearch"}, col("GridGroupModels")))
+                l.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupModels", New String() {NameOf(Model.Name), "CatalogueNo", NameOf(Model.ProductDataSheet), "UNBOUND_PDFButton", "UNBOUND_GSearch"}, col("GridGroupModels")))
 
                 ' Any face shape other than Rectangular gets the diameter columns. A new shape
                 ' value therefore falls into the round layout unless it gets its own branch here.

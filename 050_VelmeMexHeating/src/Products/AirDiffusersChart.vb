@@ -59,7 +59,7 @@ Namespace Products
                 Polylines.Add(l, $"{item.Name}")
             Next
 
-            _Legend = New VelmeMex.Drawings.Charts.Legend(Me, 2.0, -1.0, False, VelmeMex.Drawings.Charts.Legend.Placements.RightTop)
+            _Legend = New VelmeMex.Drawings.Charts.Legend(Me, 2.0, -1.0, False, VelmeMex.Drawings.Charts.Legend.Placements.InsideTopRight)
             Dim strVerAx As String = $"Παροχή αέρα (Q) σε {Units.UnitConverter.GetUnitDescription(_units.Unit_AirFlowRate, True)}"
             Dim strHorAx As String = $"Πτώση πίεσης (Δpt) σε {Units.UnitConverter.GetUnitDescription(_units.Unit_AirPressureDrop, True)}"
 

@@ -498,7 +498,7 @@ Namespace Products
             Dim pline1 As New Geometry.Polyline
             Dim pline2 As New Geometry.Polyline
             Dim pLine3 As Geometry.Polyline =
-                GetFilletedPolylineOutDoorUnit(
+                CommonSketches.GetFilletedPolylineOutDoorUnit(
                     Drawings.Constants.FanLocationSide.FrontSide,
                     pLocationPoint0,
                     H1, W1, D1,
@@ -522,7 +522,7 @@ Namespace Products
             Dim pExitAirArrowBasePoint As Geometry.Point = pLocationPoint0.PolarDown(D1 / 2 + DH / 2)
             Dim ExitArrowlen As Double = Units.ConvertDimensionsToLength(200, Length.meter) ' 20cm
 
-            Dim pExitAirArrowPLine As Polyline = GetExitAirArrowPolyline(pExitAirArrowBasePoint, ExitArrowlen,
+            Dim pExitAirArrowPLine As Polyline = CommonSketches.GetExitAirArrowPolyline(pExitAirArrowBasePoint, ExitArrowlen,
                                                                                Units.ConvertDimensionsToLength(0.05, Length.meter),
                                                                                Units.ConvertDimensionsToLength(0.1, Length.meter),
                                                                                Units.ConvertDimensionsToLength(0.1, Length.meter))

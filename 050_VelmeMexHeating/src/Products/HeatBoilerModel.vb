@@ -331,7 +331,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
         Get
             ' The body size is held in millimetres and handed over in metres, e.g. the default 600
             ' × 800 × 900 becomes 0.6, 0.8 and 0.9.
-            Dim c1 As Line = Port1.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000)
+            Dim c1 As Line = Port1.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000, ModelConnection.Directions.Inlet)
             Dim con1 As New ConnectionPort(Port:=c1, ModelConnection:=Port1, d:=ModelConnection.Directions.Inlet, ConnectionType:=ConnectionPort.ConnectionTypes.normal, RunningFluids:=PipeRunningFluid.Water, color:=Drawing.Color.Blue, Name:=String.Format("{0}-Inlet", Me.Name), Pair:=Nothing, RoutingBaseline:=Nothing, BaselinePrecision:=0.08)
             ' Without a pair, this builds the outlet and passes itself in, so the outlet does not
             ' build another inlet and the two getters stop after one step. Each read returns new
@@ -354,7 +354,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
     End Property
     ReadOnly Property ConnectionPortWaterOutlet(Optional InletPairPort As ConnectionPort = Nothing) As ConnectionPort
         Get
-            Dim c1 As Line = Port2.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000)
+            Dim c1 As Line = Port2.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000, ModelConnection.Directions.Outlet)
             Dim con2 As New ConnectionPort(Port:=c1, ModelConnection:=Port2, d:=ModelConnection.Directions.Outlet, ConnectionType:=ConnectionPort.ConnectionTypes.normal, RunningFluids:=PipeRunningFluid.Steam, color:=Drawing.Color.Red, Name:=String.Format("{0}-Outlet", Me.Name), Pair:=Nothing, RoutingBaseline:=Nothing, BaselinePrecision:=0.08)
             ' This mirrors the inlet getter: passing itself in stops the mutual recursion after
             ' one level.
@@ -455,7 +455,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
         ' here.
         Dim FilletedPolyline As Polyline = GetFilletedPolyline(New Point(Me.Center), 0, ControlBaseFace_Hor)
 
-        Dim pl00 As vdFigures.vdPolyline = FilletedPolyline.ToVdPolyline(document, pColor, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.[True], _brushColor)
+        Dim pl00 As vdFigures.vdPolyline = FilletedPolyline.ToVdPolyline(document, pColor, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, _brushColor)
         If selected Then
             Sketcher2D.MarkPolylineAsSelected(pl00)
         End If

@@ -607,7 +607,7 @@ Public Class HeatPumpModel
         End Set
     End Property
 
-    Default Public ReadOnly Property ConnectionPortWaterInlet(Optional OutletPairPort As ConnectionPort = Nothing) As ConnectionPort
+    Public ReadOnly Property ConnectionPortWaterInlet(Optional OutletPairPort As ConnectionPort = Nothing) As ConnectionPort
         Get
             ' Each access builds new ConnectionPort objects and nothing is cached, so two reads
             ' give different instances. HeatPumpTable must be set, because its HeatPumpType is

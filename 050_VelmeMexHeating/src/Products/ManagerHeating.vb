@@ -407,7 +407,7 @@ Namespace Products
 						If type = 9999 Then
 
 							'default βιβλιοθήκη, που πρέπει να είναι ανοιγμένη. Κάνε safe open
-							Dim defaultLib As ProductsLibrary = Manager.GetCachedLibrary(category, LibraryType.Default)
+							Dim defaultLib As ProductsLibrary = Me.GetCachedLibrary(category, LibraryType.Default)
 
 							'Αφού έκανες λοιπόν load την default
 
@@ -489,15 +489,15 @@ Namespace Products
 				Case VelmeMex.Products.Categories.well_pump
 					' The first constructor argument is left out, so PumpTable uses its default
 					' for it. Only the pump type differs between the three pump categories.
-					Dim t As New PumpTable(, PumpTable.Types.Well_Pump)
+					Dim t As New PumpTable("", PumpTable.Types.Well_Pump)
 					t.Models.Add(New PumpModel)
 					Return t
 				Case VelmeMex.Products.Categories.heating_cooling_pump
-					Dim t As New PumpTable(, PumpTable.Types.Heating_Cooling_Pump)
+					Dim t As New PumpTable("", PumpTable.Types.Heating_Cooling_Pump)
 					t.Models.Add(New PumpModel)
 					Return t
 				Case VelmeMex.Products.Categories.pool_pump
-					Dim t As New PumpTable(, PumpTable.Types.Pool_Pump)
+					Dim t As New PumpTable("", PumpTable.Types.Pool_Pump)
 					t.Models.Add(New PumpModel)
 					Return t
 				Case VelmeMex.Products.Categories.Radiator

@@ -626,7 +626,7 @@ Public Class RadiatorModel
                 ' starts them at the left end of the centre line instead.
                 Dim FetesPlines As List(Of Polyline) = GetRadiatorFetes(p2, 0.0, lengthUnit, FetesLines, 6)
                 For Each _polyline As Polyline In FetesPlines
-                    Dim pplVd As vdPolyline = _polyline.ToVdPolyline(document, lColor, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.ByPolyline)
+                    Dim pplVd As vdPolyline = _polyline.ToVdPolyline(document, lColor, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.LeaveAsIs)
 
                     If fillColor <> Color.Empty Then
                         pplVd.HatchProperties = New vdHatchProperties(VdConstFill.VdFillModeSolid)

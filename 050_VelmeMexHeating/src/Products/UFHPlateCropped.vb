@@ -118,7 +118,7 @@ Namespace Products
                                     ' Of all the places where the segment crosses the area, the
                                     ' one closest to v1 replaces the outside vertex, so the cut
                                     ' path ends on the area border.
-                                    closestVertex = New Geometry.Vertex(v1.GetClosest(puntosInterm), 0.0)
+                                    closestVertex = New Geometry.Vertex(DirectCast(v1, Geometry.Point).GetClosest(puntosInterm), 0.0)
                                     cleanP.VertexesEditable.Add(closestVertex)
                                 End If
                             End If

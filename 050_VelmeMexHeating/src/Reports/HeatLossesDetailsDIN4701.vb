@@ -19,7 +19,7 @@ Namespace Reports
         ''' The string table is chosen by the type name and the current language, so each language
         ''' needs its own resource file with this class's name.
         ''' </summary>
-        Private _Strings As New LocalizedStrings("Heating\rpt" & TypeName(Me) & "_" & Application.Current.Language)
+        Private _Strings As New VelmeMex.Localization.LocalizedStrings("Heating\rpt" & TypeName(Me) & "_" & Application.Current.Language)
 
         Private _Doc As Document
         Private _Project As HeatingProject

@@ -50,7 +50,7 @@ Namespace Sketches
 
             Dim BLKName As String = GetAHUBlockName(f)
             Dim attributes = GetAHUBlockAttributes(f)
-            Dim block = Document.LoadBlock(BLKName)
+            Dim block = Document.LoadBlock(BLKName, "")
             Dim ins = Document.CreateVDInsert(False, block, New VectorDraw.Geometry.gPoint(0, 0), "0", 0, 1, 1, 1, attributes)
             Figures.Add(ins)
 

@@ -93,8 +93,8 @@ Namespace Sketches
 
                             PIPE_CONTENTS(0, iRow) = (i + 1).ToString
                             PIPE_CONTENTS(1, iRow) = .Name
-                            PIPE_CONTENTS(3, iRow) = (.Qmin).ToString("N0")
-                            PIPE_CONTENTS(4, iRow) = (.Qmin60).ToString("N0")
+                            PIPE_CONTENTS(3, iRow) = EmitterQmin(obj)
+                            PIPE_CONTENTS(4, iRow) = EmitterQmin60(obj)
                             If TypeOf obj Is Radiator Then
                                 With DirectCast(obj, Radiator)
                                     PIPE_CONTENTS(2, iRow) = (.Model.Name)
@@ -140,6 +140,27 @@ Namespace Sketches
             ' The whole stack of tables is inserted as one block at pIns on the TEXT layer.
             AddListOfDomainSpecificItems = document.CreateVDInsert(True, bl, pIns, "TEXT")
             bl = Nothing
+        End Function
+
+        ''' <summary>
+        ''' The output the emitter must give at the actual temperatures, as the table shows it. Each kind
+        ''' of emitter (radiator, fan coil unit, DHW boiler) keeps its own Qmin; any other leaves the
+        ''' cell empty.
+        ''' </summary>
+        Private Shared Function EmitterQmin(emitter As Object) As String
+            If TypeOf emitter Is Radiator Then Return DirectCast(emitter, Radiator).Qmin.ToString("N0")
+            If TypeOf emitter Is FanCoilUnit Then Return DirectCast(emitter, FanCoilUnit).Qmin.ToString("N0")
+            If TypeOf emitter Is DHWBoiler Then Return DirectCast(emitter, DHWBoiler).Qmin.ToString("N0")
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' Qmin brought to the rating conditions (Qrad,60). Only radiators are rated that way; for
+        ''' other emitters the cell stays empty.
+        ''' </summary>
+        Private Shared Function EmitterQmin60(emitter As Object) As String
+            If TypeOf emitter Is Radiator Then Return DirectCast(emitter, Radiator).Qmin60.ToString("N0")
+            Return Nothing
         End Function
 
         Protected Overrides Function GetElementSketch(e As Element) As Piping.Sketches.IRiserSketch

@@ -76,7 +76,7 @@ Public Class UnderFloorSketcher
             ' arrows ahead of it in the figure list; no return line is drawn.
             Case UnderfloorCircuit.PipeLineDefinitions.FreeHand
                 supplyPolyline = New Polyline(ufh.CircuitPolyline)
-                ufhSketch.Figures.AddRange(GetFlowTrianglesFigures(document, supplyPolyline, supplyColor, 0.015, 0.15))
+                ufhSketch.Figures.AddRange(CommonSketches.GetFlowTrianglesFigures(document, supplyPolyline, supplyColor, 0.015, 0.15))
         End Select
 
         If Not supplyPolyline Is Nothing Then
@@ -123,7 +123,7 @@ Public Class UnderFloorSketcher
 
         ' LegendAngle is stored in degrees; the legend figures take radians.
         Dim legendAngle As Double = Angle.DToR(ufh.LegendAngle, False)
-        ufhSketch.Figures.AddRange(GetLegendFigures(document, ufh.LegendPoint, ufhName, ufh.LegendContents,
+        ufhSketch.Figures.AddRange(CommonSketches.GetLegendFigures(document, ufh.LegendPoint, ufhName, ufh.LegendContents,
                                                     ufh.LegendTextHeightFinal, ufh.LegendWidth, legendAngle,
                                                     legendTextColor, False))
 

@@ -582,14 +582,14 @@ Namespace Tools
                     ' The accessory editor works on the pipe link attached to this port. Its
                     ' command's changes are merged into the returned list, so one undo step covers
                     ' them.
-                    Dim cmd = EditElementAccessories(ActiveProject, VDControl3D, bTank, bTank.PipeLinks.GetLinkByElementPort(bTank.InletAccessoriesPort_a1.ElementPort))
+                    Dim cmd = Piping.UI.Util.EditElementAccessories(ActiveProject, VDControl3D, bTank, bTank.PipeLinks.GetLinkByElementPort(bTank.InletAccessoriesPort_a1.ElementPort))
                     If cmd IsNot Nothing Then
                         ret.AddRange(cmd.Changes)
                     End If
 
                 Case "outletaccessoriesport_a2"  'ΑΞΕΣΟΥΑΡ ΕΞΟΔΟΥ
                     Dim link = bTank.PipeLinks.GetLink(ModelConnection.Directions.out, ConnectionPort.ConnectionTypes.DHW)
-                    Dim cmd = EditElementAccessories(ActiveProject, VDControl3D, bTank, bTank.PipeLinks.GetLinkByElementPort(bTank.OutletAccessoriesPort_a2.ElementPort))
+                    Dim cmd = Piping.UI.Util.EditElementAccessories(ActiveProject, VDControl3D, bTank, bTank.PipeLinks.GetLinkByElementPort(bTank.OutletAccessoriesPort_a2.ElementPort))
                     If cmd IsNot Nothing Then
                         ret.AddRange(cmd.Changes)
                     End If
@@ -629,7 +629,7 @@ Namespace Tools
 
         Private ReadOnly Property ViewAction As Boolean
             Get
-                Return document.IsInViewAction()
+                Return Architectural.Tools.Util.IsInViewAction(document)
             End Get
         End Property
 

@@ -113,7 +113,7 @@ Namespace Tools
 			imagepath32 = "Architectural\auto_rotate_32.png"
 			LocalizationKey = Strings("Tool_HELAutoRotate")
 			LocalizationTooltipKey = Strings("Tool_HELAutoRotate")
-			Dim AutoRotate As New StateButton("HGAutoRotate", LocalizationKey, LocalizationTooltipKey, imagepath16, imagepath32, ToolSize.Small, "HELRotAngle", Nothing, True)
+			Dim AutoRotate As New StateButton("HGAutoRotate", LocalizationKey, LocalizationTooltipKey, imagepath16, imagepath32, Tool.ToolSize.Small, "HELRotAngle", Nothing, True)
 
 			'NUMERICUPDOWN BUTTONS
 

@@ -274,7 +274,7 @@ Namespace Tools
 			Dim imageKey As String = ("Heating\radiator_32_settings.png")
 			Dim ToolKey As String = "RadiatorParameters"
 			Dim ColorsButton As New Button(ToolKey, MyStrings("Tool_Radiator" & "Parameters"), MyStrings("Tool_Radiator" & "Parameters"),
-				                          imageKey, imageKey, WindowsForms.Toolsets.Tool.ToolSize.LargeWithText, "")
+				                          imageKey, imageKey, WindowsForms.Toolsets.Tool.ToolSize.Large, "")
 			ColorsButton.Visible = (Me.Type = HeatEmitterTool.ElementType.Radiator)
 			
 			imageKey = "Architectural\wall_elevation_16.png"
@@ -798,7 +798,7 @@ Namespace Tools
 						Dim table = dhwb.ModelTable
 						' Tank-type boilers also list the UPPER_* values; other boiler types list
 						' only the LOWER_* ones.
-						Dim isBollerTank As Boolean = table.DHWBoilerType = CrossDomain.Products.DHWBoilerTable.DHWBoilerTypes.DHWBoiler_Tank
+						Dim isBollerTank As Boolean = table.DHWBoilerType = CrossDomain.Products.DHWBoilerTable.DHWBoilerTypes.DoubleCoil
 						If isBollerTank Then
 							proGrid.AddProperties({"Name", "Flat", "PipeRouteName", "GwMode", "G", "Dt", "Efficiency", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "m", "Thita_V", "Thita_R", "CW_T", "HW_T", "UPPER_Q", "UPPER_AREA", "UPPER_G", "UPPER_Dp", "UPPER_PORT", "LOWER_Q", "LOWER_AREA", "LOWER_G", "LOWER_Dp", "LOWER_PORT", "Point", "Elevation", "Angle", "LegendVisible",
 							                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories", "OutletAccessories"})

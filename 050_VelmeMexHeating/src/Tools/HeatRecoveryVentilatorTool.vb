@@ -501,7 +501,7 @@ Public Class HeatRecoveryVentilatorTool
     End Function
     Private ReadOnly Property ViewAction As Boolean
         Get
-            Return IsInViewAction(document)
+            Return Architectural.Tools.Util.IsInViewAction(document)
         End Get
     End Property
     Private Sub ArrowClick(sender As Object, e As EventArgs)

@@ -27,7 +27,7 @@ Namespace Tools
         Public Sub DeleteFloor(sender As Object, e As EventArgs)
             ' All removals go into this one command, so a single undo brings back the floor, its
             ' rooms and their underfloor circuits together.
-            Dim cmd As New DeleteFloorCommand With {.Project = _project, .Floor = SelectedFloor}
+            Dim cmd As New DeleteFloorCommand(_project.Building, SelectedFloor, Applications.SimpleLocalization.L("Delete floor", "Διαγραφή ορόφου"))
             ' Rooms match by reference to the selected floor object, not by name or level.
             For Each r As Room In _project.Rooms.Where(Function(room) room.ArchRoom.Floor Is cmd.Floor)
                 cmd.Changes.Add(UndoableChange.RemoveFromList(r, _project.Rooms))
@@ -40,7 +40,7 @@ Namespace Tools
                     cmd.Changes.Add(c)
                 Next
             Next
-            ExecuteCommand(cmd)
+            RaiseEvent UndoableCommand(cmd)
         End Sub
 
     End Class

@@ -125,7 +125,7 @@ Namespace Tools
             Grp.Tools.Add(New WindowsForms.Toolsets.Button("ProjectObjectsLegendSettings", SimpleLocalization.L("Legend", "Λεζάντα"), stObjectsLegendSettings, stLegends, stLegends, Tool.ToolSize.Normal, "", True, True))
 
             Dim pLegends As New PopupMenu("LegendTool", "", stAdd, stLegendSmall, stLegendLarge)
-            pLegends.Style = PopupMenu.DropDownStyle.Image
+            pLegends.Style = PopupMenu.DropDownStyle.Segmented
             ' Each key is "SymbolsLegendTool" followed by the enum member name, e.g.
             ' "SymbolsLegendToolUFHCircuitsPerRoom". Renaming a LegendType member changes the key.
             ' All five options share the "Legends" group name.

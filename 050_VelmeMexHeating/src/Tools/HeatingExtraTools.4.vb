@@ -241,7 +241,7 @@ Namespace Tools
                 RoomTexts.Add(String.Format("A = {0:N2} {1}", room.Area, UnitArea))
                 RoomTexts.Add(String.Format("V = {0:N2} {1}", ProjectRoom.ArchRoom.Volume, UnitVolume))
                 ' The load symbol follows the selected heat loss standard.
-                Dim q As String = If(_project.HeatingSettings.HeatLossStandard = VelmeMex.CentralHeating.HeatLoadCalculationStandard.EN12831, "ΦHL", "QN")
+                Dim q As String = If(_project.HeatingSettings.HeatLossStandard = VelmeMex.Heating.CentralHeating.HeatLoadCalculationStandard.EN12831, "ΦHL", "QN")
                 ' The load line appears only for a positive load. N0 rounds to whole units, for
                 ' example 1234.6 becomes "1,235" with en-US formatting.
                 If ProjectRoom.QN > 0.0 Then RoomTexts.Add(String.Format("{0} = {1:N0} {2}", q, ProjectRoom.QN, UnitP))
@@ -304,7 +304,7 @@ Namespace Tools
             ElseIf TypeOf element Is Piping.Elements.Manifold Then
                 Return New ManifoldTool().GetMoveChanges(fromPoint, toPoint, element)
             ElseIf TypeOf element Is Piping.Elements.Pump Then
-                Return New PumpTool().GetMoveChanges(fromPoint, toPoint, TryCast(element, Piping.Elements.Pump))
+                Return PumpTool.GetMoveChanges(fromPoint, toPoint, TryCast(element, Piping.Elements.Pump))
             ElseIf TypeOf element Is Heating.Elements.ConnectionPipe Then
                 ' Connection pipes and fittings are only moved on their own. With several elements
                 ' selected, this branch falls through and returns an empty change list.

@@ -130,7 +130,7 @@ Partial Public Class HeatingExtraTools
             .ComboBoxItems.Clear()
             ' The "-" entry carries Nothing, so picking it leaves the room without a flat.
             .ComboBoxItems.Add(New WindowsForms.XComboItem("-", Nothing))
-            For Each f In VelmeMex.Architectural.Elements.Building.Flats
+            For Each f In Building.Flats
                 .ComboBoxItems.Add(New WindowsForms.XComboItem(f.Name, f))
             Next
         End With
@@ -142,7 +142,7 @@ Partial Public Class HeatingExtraTools
                 .EditorType = PropertiesGrid.EditorTypes.ComboBox
                 ' DropDown lets the user type a name that is not in the room names library.
                 .ComboBoxStyle = System.Windows.Forms.ComboBoxStyle.DropDown
-                For Each d In VelmeMex.Libraries.Descriptions.SharedLib().GetDescriptions(VelmeMex.Libraries.Descriptions.CategorySelectors.RoomNames).GetItems(Nothing, "Text", System.ComponentModel.ListSortDirection.Ascending)
+                For Each d In VelmeMex.Libraries.Descriptions.SharedLib().GetDescriptions(VelmeMex.Libraries.Descriptions.CategorySelectors.Rooms).GetItems(Nothing, "Text", System.ComponentModel.ListSortDirection.Ascending)
                     .ComboBoxItems.Add(New WindowsForms.XComboItem(d.Text, d.Text))
                 Next
             End With

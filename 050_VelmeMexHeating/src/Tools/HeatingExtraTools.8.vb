@@ -109,7 +109,7 @@ Namespace Tools
                         ' Floor.
                         Dim Floor As Floor = myNode.Parent.Tag
                         Dim Flat As VelmeMex.Heating.Elements.Flat = myNode.Tag
-                        For Each Room In Flat.GetRooms.ToList.ToExtendedList.Sort("Name")
+                        For Each Room In TSystem.ComponentModel.ExtensionMethods.ToExtendedList(Flat.GetRooms.ToList).Sort("Name")
                             If Room.Floor Is Floor Then
                                 ' Rooms with no heating record in the project are left out of the
                                 ' tree.
@@ -408,7 +408,7 @@ Namespace Tools
                     Case "bu"
                         ' The reduction factor is edited only when exactly one object is selected.
                         If selection.Count = 1 Then
-                            Dim tDtl As VelmeMex.Libraries.DataTableLibrary = DirectCast(TOTEE.Libraries.UValues(_project.Units), VelmeMex.Libraries.DataTableLibrary)
+                            Dim tDtl As VelmeMex.Libraries.DataTableLibrary = DirectCast(TOTEE.Libraries.UValues.UValues(_project.Units), VelmeMex.Libraries.DataTableLibrary)
 
                             Dim dt As DataTable = tDtl.Table("LibBuFactors_EN12831_TableD4").DataTable
                             ' The displayed name column depends on the application language, and
@@ -433,7 +433,7 @@ Namespace Tools
         ''' This returns an empty list when the dialog is cancelled.
         ''' </summary>
         Private Function EditRoomVolume(room As Room) As IEnumerable(Of Undo.UndoableChange)
-            Dim frm As New UI.frmEditRoomVolume(room.ArchRoom)
+            Dim frm As New Architectural.UI.frmEditRoomVolume(room.ArchRoom)
 
             If frm.ShowDialog <> DialogResult.OK Then
                 Return New List(Of Undo.UndoableChange)

@@ -58,9 +58,9 @@ Namespace Tools
           Return Nothing
 
         Case "splitpipebtn"
-          RaiseEvent SetActiveTool("LoopPipeTool", Piping.Tools.PipeTool.Mode.Split)
+          RaiseEvent SetActiveTool("LoopPipeTool", Piping.Tools.PipeTool.Mode.SplitPipe)
         Case "bypasspipebtn"
-          RaiseEvent SetActiveTool("LoopPipeTool", Piping.Tools.PipeTool.Mode.Bypass)
+          RaiseEvent SetActiveTool("LoopPipeTool", Piping.Tools.PipeTool.Mode.CreateByPass)
 
         Case "chamferangle"
           RaiseEvent SetActiveTool("LoopPipeTool", Piping.Tools.PipeTool.Mode.ChamferAngle)

@@ -243,7 +243,7 @@ Namespace Tools
             ' and the return "FP6".
             Dim pipeCount = Me.Building.CountElements(GetType(Piping.Elements.ConnectionPipe)) + 1
 
-            Dim pipe = pipeTool.CreateConnectionPipe("FP" & pipeCount, PipeRunningFluid.HotWater, plines.First(), manifold, underfloorCircuit, ActiveFloor)
+            Dim pipe = pipeTool.CreateConnectionPipe("FP" & pipeCount, PipeRunningFluid.HotWater, plines.First(), manifold, underfloorCircuit, Me.Building.ActiveFloor)
             pipe.PipeRoute = pipeRoute
             pipe.PipeRoute.Calculate()
 
@@ -261,7 +261,7 @@ Namespace Tools
             pipeCount += 1
 
             ' replace left line with return pipe
-            Dim pipe2 = pipeTool.CreateConnectionPipe("FP" & pipeCount, PipeRunningFluid.HotWater, plines(1), underfloorCircuit, manifold, ActiveFloor)
+            Dim pipe2 = pipeTool.CreateConnectionPipe("FP" & pipeCount, PipeRunningFluid.HotWater, plines(1), underfloorCircuit, manifold, Me.Building.ActiveFloor)
             pipe2.PipeRoute = pipeRoute
             ' The tag is set up once, after both pipes share the route, so it covers the pair.
             Dim pipeTagInit = New Piping.Tools.PipeTagInitializer(_Project.PipeSettings)

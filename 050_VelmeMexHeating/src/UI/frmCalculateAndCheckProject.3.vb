@@ -100,10 +100,10 @@ Partial Public Class frmCalculateAndCheckProject
 
         ' The project name can hold characters that are invalid in file names, so they are removed
         ' before the name is used.
-        Dim Outfile As String = RemoveBadCharactersFromFileName($"{_Project.Name}_project_calculations_and_checks")
+        Dim Outfile As String = FileSystem.RemoveBadCharactersFromFileName($"{_Project.Name}_project_calculations_and_checks")
         ' Every grid in Grids goes into a single .xls file in the chosen folder, named after the
         ' project.
-        Global.VelmeMex.WindowsForms.Infragistics.Grids.ExportListOfDBGridToExcel(Grids.ToList, CombinePaths(f, $"{Outfile}.xls"))
+        Global.VelmeMex.WindowsForms.Infragistics.Grids.ExportListOfDBGridToExcel(Grids.ToList, FileSystem.CombinePaths(f, $"{Outfile}.xls"))
 
     End Sub
 

@@ -81,7 +81,7 @@ Public Class pnlFCUSettings
     Private Sub UpdateUnBoundControls()
     End Sub
 
-    Public Sub UpdateControls(Optional arg As Object = Nothing) Implements IRaisesGenericEvent.UpdateControls
+    Public Sub UpdateControls(Optional arg As Object = Nothing)
         XControls.Update()
         ' Hides the ducted-unit group when that module is absent; its controls are still updated.
         groupDuctedUnits.Visible = Utils.HasDuctedFanCoilUnitsModule
@@ -109,7 +109,7 @@ Public Class pnlFCUSettings
         Get
             ' Created on first read; UpdateMyToolset expects this property to have been read
             ' already.
-            If MyToolset Is Nothing Then MyToolset = Toolset.GetToolset("TabGeneral", MyStrings("TabGeneral"))
+            If MyToolset Is Nothing Then MyToolset = Toolset.GetToolset("TabGeneral", MyStrings("TabGeneral"), "")
             Return MyToolset
         End Get
     End Property

@@ -84,7 +84,7 @@ Public Class pnlFloorHeatingSettings
         xGrid.CurrentUnits = _Units.GetUnitDescriptions(True)
         ' DNString is locked, so users edit only the radius of each existing pipe size and the
         ' size list stays fixed.
-        xGrid.LockColumns(New String() {"DNString"})
+        xGrid.LockColumns(New String() {"DNString"}, True)
         xGrid.Localize(VelmeMex.Applications.Application.Current.Language)
         Me.GridPipeDNRads.DisplayLayout.Bands(0).ColHeaderLines = 2
         GridPipeDNRads.Text = _strings("GridPipeDNRads_Title")

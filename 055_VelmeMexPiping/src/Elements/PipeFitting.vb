@@ -71,6 +71,8 @@ Namespace Elements
             StopEnd
             ''' <summary>A straight joint between two pipes in line.</summary>
             Coupling
+            ''' <summary>A V-valve: its branches leave straight from the fitting (drawn without elbows in the hydronic tree).</summary>
+            VValve
         End Enum
 
         Public Enum Size

@@ -4,6 +4,12 @@ Public Enum TypeOfManifold
     BoilerRoomManifold
     SanitaryManifold
     CustomMadeManifold
+    ''' <summary>The product-library kinds of manifold, appended so stored values keep their numbers.</summary>
+    Collector
+    Manifold
+    Small_Diameter_Collector
+    Shunt_Manifold
+    DifferentialManifold
 End Enum
 Public Enum CustomManifoldSecondaryPortDirection
     DownWards

@@ -25,6 +25,10 @@ Namespace Products
             PressureRise
             SewageLift
             FirePump
+            ''' <summary>The heating products library's pump kinds, appended so stored values keep their numbers.</summary>
+            Well_Pump
+            Heating_Cooling_Pump
+            Pool_Pump
         End Enum
 
         Enum FirePumpDrive

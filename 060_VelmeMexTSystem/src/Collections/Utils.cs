@@ -103,5 +103,18 @@ namespace VelmeMex.TSystem.Collections
           result[array[0, column]] = array[1, column];
       return result;
     }
+
+    /// <summary>
+    /// True when the items are all of one and the same runtime type (radiators only, rooms
+    /// only...), so one editor can take them together; False for a mixed list, a null item, or
+    /// none at all.
+    /// </summary>
+    public static bool IsHomogeneous<T>(IEnumerable<T> items)
+    {
+      var all = items?.ToList();
+      if (all == null || all.Count == 0 || all[0] == null) return false;
+      var firstType = all[0].GetType();
+      return all.All(item => item != null && item.GetType() == firstType);
+    }
   }
 }

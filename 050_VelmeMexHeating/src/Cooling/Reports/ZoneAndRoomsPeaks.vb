@@ -62,7 +62,7 @@ Public Class ZoneAndRoomsPeaks
             ' Rooms are listed by Name, ascending. An empty list gets the no-rooms message. A zone
             ' whose rooms are all non-air-conditioned still gets the four tables, with headers
             ' only and zero totals.
-            Dim rooms = _project.Rooms(flat).ToList().ToExtendedList(Of Room)().Sort("Name", ListSortDirection.Ascending)
+            Dim rooms = _project.Rooms(flat).ToList().ToExtendedList().Sort("Name", ListSortDirection.Ascending)
             If rooms.Count > 0 Then
                 Content.Add(GetBody1Table(flat, rooms))
                 Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmallLabel")))

@@ -198,10 +198,10 @@ Namespace Libraries.UI
 
         Private Sub InitializeGrids()
 
-            _XGridHeatFlows = New WindowsForms.XGrid(GridHeatFlows, WindowsForms.Infragistics.Grids.GridMode.ReadOnly, Applications.Application.Current.Language, _Controls.Translations, Me.Name, {"Ti", "VA50_q", "VA50_TFm", "VA100_q", "VA100_TFm", "VA150_q", "VA150_TFm", "VA200_q", "VA200_TFm", "VA300_q", "VA300_TFm"}, WindowsForms.Grid.GridLayoutType.UseGridSetup)
+            _XGridHeatFlows = New WindowsForms.XGrid(GridHeatFlows, WindowsForms.Infragistics.Grids.GridMode.ReadOnly, Applications.Application.Current.Language, _Controls.Translations, Me.Name, {"Ti", "VA50_q", "VA50_TFm", "VA100_q", "VA100_TFm", "VA150_q", "VA150_TFm", "VA200_q", "VA200_TFm", "VA300_q", "VA300_TFm"}, 1)
             _XGridHeatFlows.SetInitiateGridMethod(AddressOf InitiateGridHeatFlows)
 
-            _XGridCovers = New WindowsForms.XGrid(GridFloorCovers, WindowsForms.Infragistics.Grids.GridMode.ReadOnly, Applications.Application.Current.Language, _Controls.Translations, Me.Name, {"Name", "Rb"}, WindowsForms.Grid.GridLayoutType.UseGridSetup)
+            _XGridCovers = New WindowsForms.XGrid(GridFloorCovers, WindowsForms.Infragistics.Grids.GridMode.ReadOnly, Applications.Application.Current.Language, _Controls.Translations, Me.Name, {"Name", "Rb"}, 1)
             _XGridCovers.SetInitiateGridMethod(AddressOf InitiateGridCovers)
             _XGridCovers.ShowSymbols = False
 

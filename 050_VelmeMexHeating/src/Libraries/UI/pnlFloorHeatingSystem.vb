@@ -34,17 +34,17 @@ Partial Public Class pnlFloorHeatingSystem
 	Friend WithEvents labelTHITA_m As System.Windows.Forms.Label
 	Friend WithEvents lblMean As System.Windows.Forms.Label
 	Friend WithEvents groupDesignTemperatures1 As GroupBox
-	Friend WithEvents textTHITA_R As NumericUpDown
+	Friend WithEvents textTHITA_R As System.Windows.Forms.NumericUpDown
 	Friend WithEvents labelUnitTemperature5 As System.Windows.Forms.Label
 	Friend WithEvents labelUnitTemperature4 As System.Windows.Forms.Label
 	Friend WithEvents labelSymbolThitaR As System.Windows.Forms.Label
 	Friend WithEvents labelSymbolThitaV As System.Windows.Forms.Label
 	Friend WithEvents lblReturn1 As System.Windows.Forms.Label
-	Friend WithEvents textTHITA_V As NumericUpDown
+	Friend WithEvents textTHITA_V As System.Windows.Forms.NumericUpDown
 	Friend WithEvents lblSupply1 As System.Windows.Forms.Label
 	Friend WithEvents labelUnitTemperature As System.Windows.Forms.Label
 	Friend WithEvents labelSymbolThitaI As System.Windows.Forms.Label
-	Friend WithEvents textTHITA_I As NumericUpDown
+	Friend WithEvents textTHITA_I As System.Windows.Forms.NumericUpDown
 	Friend WithEvents lblRoomTemperature1 As System.Windows.Forms.Label
 	Friend WithEvents grpCoolingSurface As GroupBox
 	Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -53,7 +53,7 @@ Partial Public Class pnlFloorHeatingSystem
 	Friend WithEvents labelUnitLength4 As System.Windows.Forms.Label
 	Friend WithEvents lblPipeDensity As System.Windows.Forms.Label
 	Friend WithEvents labelSymbolVA As System.Windows.Forms.Label
-	Friend WithEvents textTcm As NumericUpDown
+	Friend WithEvents textTcm As System.Windows.Forms.NumericUpDown
 	Friend WithEvents Label3 As System.Windows.Forms.Label
 	Friend WithEvents lblDifferencialTemperature2 As System.Windows.Forms.Label
 	Friend WithEvents labelD_THITA_H As System.Windows.Forms.Label
@@ -61,12 +61,12 @@ Partial Public Class pnlFloorHeatingSystem
 	Friend WithEvents labelCoefficients As System.Windows.Forms.Label
 	Friend WithEvents groupRoomData As GroupBox
 	Friend WithEvents labelSymbolqA As System.Windows.Forms.Label
-	Friend WithEvents NumericUpDown4 As NumericUpDown
+	Friend WithEvents NumericUpDown4 As System.Windows.Forms.NumericUpDown
 	Friend WithEvents lblRequiredThermalFlow As System.Windows.Forms.Label
 	Friend WithEvents labelQH As System.Windows.Forms.Label
 	Friend WithEvents lblFloorCoefficient As System.Windows.Forms.Label
 	Friend WithEvents labelUnitPipeThermalPerformance As System.Windows.Forms.Label
-	Friend WithEvents numericThermalPerformance As NumericUpDown
+	Friend WithEvents numericThermalPerformance As System.Windows.Forms.NumericUpDown
 	Friend WithEvents labelPipeThermalPerformance As System.Windows.Forms.Label
 	Friend WithEvents checkBoxPipeThermalPerformance As CheckBox
 #End Region

@@ -103,7 +103,7 @@ Public Class RadiatorKitAccessory
             ' point, so the joined ports stay together.
             _transformationMatrix.TranslateMatrix(-1 * InletPortOfRadiator.Point.TogPoint)
             ' The angle difference goes in as is, with no DToR, unlike the degree sum below.
-            _transformationMatrix.RotateAboutAxis(InletPortOfRadiator.DirectionVector.ToVdVector, currentAngle - Angle.NormalizeAnglePi(RotationFactor))
+            _transformationMatrix.RotateAboutAxis(InletPortOfRadiator.DirectionVector.ToVdVector, currentAngle - Geometry.Angle.NormalizeAnglePi(RotationFactor))
             _transformationMatrix.TranslateMatrix(InletPortOfRadiator.Point.TogPoint)
 
         ElseIf (Model.Modeler.CanRotateOnAxis AndAlso RotationOnAxis <> 0) OrElse (InletPortOfRadiator.DirectionVector.IsVertical3D AndAlso RadiatorAngle <> 0) Then

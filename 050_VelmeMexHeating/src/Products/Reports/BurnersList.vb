@@ -79,7 +79,7 @@ Public Class BurnersList
             With tblFamily
                 .Cell_ActiveStyle = _Doc.GetStyle("SmallLabel")
                 .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
-                .Cell_ActiveBackColor() = Nothing
+                .Cell_ActiveBackColor = Nothing
 
                 .AddCell(_Strings.LocalizedString("Manufacturer"), Nothing, Document.ReportTableHeaderColor, , , , , 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 .AddCell(Fam.ManufacturerName)
@@ -123,7 +123,7 @@ Public Class BurnersList
                     .AddCells(New String() {"", "", unitTexts("Height"), unitTexts("Length"), unitTexts("Depth"), unitTexts("KG"), "", "kg/h", unitTexts("Qmin")})
 
                 End If
-                .Cell_ActiveBackColor() = Nothing
+                .Cell_ActiveBackColor = Nothing
 
                 ' Numbering restarts at 1 for each family.
                 Row = 0

@@ -51,7 +51,7 @@ Namespace Products.Reports
                 ' the report. With no families, or a first family without models, the "[mm]",
                 ' "[W]" and "[kg]" defaults stay. The dictionary must hold the keys "Q60",
                 ' "Height" and "KG", or the indexer throws KeyNotFoundException.
-                Dim dTexts As Dictionary(Of String, String) = GetPropertyUnitTexts(_Families(0).Models(0), True)
+                Dim dTexts As Dictionary(Of String, String) = Units.GetPropertyUnitTexts(_Families(0).Models(0), True)
                 _unitP = dTexts("Q60")
                 _unitDim = dTexts("Height")
                 _unitWt = dTexts("KG")

@@ -586,7 +586,7 @@ Partial Public Class pnlAirDiffuserModelSpecific
                 MyToolSet = New Toolsets.Toolset(Me.Name)
 
                 'Add tab to toolSET
-                Dim tab1 As New Toolsets.RibbonTab("TabLibProducts")
+                Dim tab1 As New Toolsets.RibbonTab("TabLibProducts", "")
                 MyToolSet.Ribbon.AddTabs(tab1)
 
                 'Model Group is necessary

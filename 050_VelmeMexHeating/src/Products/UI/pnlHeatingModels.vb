@@ -252,7 +252,7 @@ Public Class pnlHeatingModels
     End Sub
 
     Private Sub _xModels_ChangedData(ByVal sender As VelmeMex.WindowsForms.XControl, ByVal cmd As VelmeMex.Undo.Command) Handles ΧModels.ChangedData
-        Dim lastModification As Date = [Date].Now
+        Dim lastModification As Date = DateTime.Now
         Call cmd.Changes.Add(New Undo.UndoableChange(pnlProducts.CurrentTable, "LastRevision", lastModification, pnlProducts.CurrentTable.LastRevision, Nothing, ""))
         pnlProducts.CurrentTable.LastRevision = lastModification
         RaiseEvent DataChanged(cmd, sender)
@@ -377,7 +377,7 @@ Public Class pnlHeatingModels
             If layout.Bands(0).Columns.Exists("LampType") Then
                 layout.Bands(0).Columns("LampType").Style = ColumnStyle.DropDownList
                 layout.Bands(0).Columns("LampType").ValueList = layout.ValueLists.Item("LampTypes")
-                layout.Bands(0).Columns("LampType").CellAppearance.TextHAlign = HAlign.Left
+                layout.Bands(0).Columns("LampType").CellAppearance.TextHAlign = Global.Infragistics.Win.HAlign.Left
             End If
 
             If layout.Bands(0).Columns.Exists("EnergyLabel_Heating") Then

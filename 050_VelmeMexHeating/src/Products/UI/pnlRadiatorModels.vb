@@ -345,7 +345,7 @@ Public Class pnlRadiatorModels
         Next
         ' Cut, copy and paste are allowed for an All_Objects library or when the container permits
         ' editing.
-        If ((Not ActiveLibrary Is Nothing AndAlso ActiveLibrary.Type = ObjLibTypeEnum.All_Objects) Or pnlProducts.CanEdit()) Then
+        If ((Not ActiveLibrary Is Nothing AndAlso ActiveLibrary.Type = VelmeMex.Libraries.LibraryType.Assets) Or pnlProducts.CanEdit()) Then
             cmnuCutModels.Enabled = True
             cmnuCopyModels.Enabled = True
             cmnuPasteModels.Enabled = True
@@ -379,7 +379,7 @@ Public Class pnlRadiatorModels
         ' lists built the first time.
         If Not layout.ValueLists.Exists("EnergyLabelLetters") Then
             Dim ELList = layout.ValueLists.Add("EnergyLabelLetters")
-            Dim allAgencies As Array = Enumeration.GetAllEnumValues(EnergyLabelLetters.Undefined)
+            Dim allAgencies As Array = Enumeration.GetAllEnumValues(EnergyLabelLetters.None)
             For Each de As EnergyLabelLetters In allAgencies
                 ELList.ValueListItems.Add(de, de.ToString)
             Next
@@ -675,11 +675,11 @@ Public Class pnlRadiatorModels
                 Next
                 'Cálculo de la posición del desplegable
                 Dim r As Infragistics.Win.UIElement = e.Cell.GetUIElement
-                Dim zr As Rectangle = r.Rect
+                Dim zr As System.Drawing.Rectangle = r.Rect
                 ' The cell rectangle is in grid coordinates. These match the panel's because
                 ' GridModels is docked to fill at (0,0). The dropdown is right-aligned under the
                 ' cell, 3 pixels down.
-                DBGrid2Aux.Location = New Point(zr.Right - DBGrid2Aux.Width + 3, zr.Bottom + 3)
+                DBGrid2Aux.Location = New System.Drawing.Point(zr.Right - DBGrid2Aux.Width + 3, zr.Bottom + 3)
                 DBGrid2Aux.BringToFront()
                 DBGrid2Aux.Visible = True
                 ' The row is committed and made active so that ActiveModel refers to this

@@ -125,11 +125,11 @@ Public Class pnlBuildingSummary
     End Function
 
     Private Sub AddGridZonesSummaryGroups()
-        ClearGroups(GridZonesSummary.DisplayLayout)
+        Grids.ClearGroups(GridZonesSummary.DisplayLayout)
         For Each grp In GridZonesSummaryGroupProperties
             ' The group key doubles as the translation key; the dictionary indexer throws if the
             ' key has no translation in the current language.
-            AddGroup(GridZonesSummary.DisplayLayout, grp.A, Translations(grp.A), grp.B, grp.C, Nothing)
+            Grids.AddGroup(GridZonesSummary.DisplayLayout, grp.A, Translations(grp.A), grp.B, grp.C, Nothing)
         Next
     End Sub
 
@@ -231,7 +231,7 @@ Public Class pnlBuildingSummary
     Private Sub ExportToExcel()
         ' The list order sets the order in which the grids are exported.
         Dim grids = New List(Of UltraGrid) From {GridZonesSummary, GridChecks}
-        ExportListOfDBGridToExcel(grids, "")
+        Global.VelmeMex.WindowsForms.Infragistics.Grids.ExportListOfDBGridToExcel(grids, "")
     End Sub
 
 #End Region

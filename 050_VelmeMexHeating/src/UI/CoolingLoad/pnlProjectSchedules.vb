@@ -89,7 +89,7 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
     ''' The format name must match the one used by ClipboardCopy and ClipboardPaste.
     ''' </summary>
     Private Function HaveRowsToPaste() As Boolean
-        Return ClipboardContainsData("ProjectSchedules")
+        Return WindowsForms.Util.ClipboardContainsData("ProjectSchedules")
     End Function
 
     Private ReadOnly Property GridVisibleColumns() As String()
@@ -263,7 +263,7 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
     End Sub
 
     Private Sub pnlProjectSchedules_Load(sender As Object, e As EventArgs) Handles Me.Load
-        vd.SetCustomMousePointer(New Cursor(GetIcon("cursors\black_arrow.png", -1).ToBitmap().GetHicon))
+        vd.SetCustomMousePointer(New Cursor(Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap().GetHicon))
 
         Dim ts = ToolsHandler.GetVDrawToolStrip(vd.ActiveDocument,
                                                  AddressOf toolClick)

@@ -77,7 +77,7 @@ Public Class pnlViewCoolingLoadProfiles
         _Units = project.Units
         _Toolset = GetToolset()
         _xControls = New XControlList(Me, $"Heating\{Name}", False)
-        UnitW = UnitConverter.GetUnitDescription(Me.project.Units.Unit_Power, True)
+        UnitW = VelmeMex.Units.UnitConverter.GetUnitDescription(Me.project.Units.Unit_Power, True)
 
         Localize(Application.Current.Language)
 

@@ -111,7 +111,7 @@ Namespace Products.Heating.Sketches
                 Dim m As ManifoldModel = Model
                 ' Manifolds get no connection arrows, only the body. This overload also takes no
                 ' colour arguments.
-                m.GetModel3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, RenderMode).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, RenderMode, 0, ManifoldNoOfHeaders.Both).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
             ElseIf TypeOf Model Is PumpModel Then
                 Dim m As PumpModel = Model
                 m.GetModel3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, RenderMode).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
@@ -146,7 +146,7 @@ Namespace Products.Heating.Sketches
                 End If
             ElseIf TypeOf Model Is HRVModel Then
                 Dim m As HRVModel = Model
-                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                m.GetModel3DFigures(myDoc.vdDoc, Color.LightGray, VdConstLayer.NormalLt, RenderMode, VdConstColor.PaleYellow, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionSpigotSAOutlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionSpigotRAInlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 m.ConnectionSpigotOAInlet.GetArrow3DFigures(myDoc.vdDoc, VdConstLayer.NormalLt, VdConstColor.PaleYellow).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
