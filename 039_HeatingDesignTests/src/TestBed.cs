@@ -26,7 +26,7 @@ namespace HeatingDesignTests
 				// Lazily create a project through the ribbon only when none exists yet.
 				if (project == null)
 				{
-					mainForm.ClickRibbonButton("NewProjectTool");
+					mainForm.ClickRibbonButton("NewProject");
 					
 					project = mainForm.Project;
 				}
@@ -51,7 +51,7 @@ namespace HeatingDesignTests
 			// The mock license must be set before the main form is built.
 			License.InitMock("Greek","HeatingDesign","Pro",999,"TestCustomer","UFHDryType,CoolingLoads,PsychrometricChart,DuctedFanCoilUnits");
 			mainForm = new frmProjectMain();
-			mainForm.ClickRibbonButton("NewProjectTool");
+			mainForm.ClickRibbonButton("NewProject");
 			project = mainForm.Project;
 		}
 	}

@@ -258,20 +258,14 @@ Public Enum Categories
 
     ''' <summary>
     ''' Heating categories the heating program names on their own: the manifold kinds, the pipe
-    ''' kinds, the measurement tables of the air terminals and the pump and pool kinds, each with a
-    ''' value of its own from 601 on, since the heating manager keys dictionaries by them.
+    ''' kinds, the measurement tables of the air terminals and the pump and pool kinds that have no
+    ''' catalogue category, each with a value of its own from 601 on, since the heating manager
+    ''' keys dictionaries by them.
     ''' </summary>
-    <Attributes.Domain(Domain.Heating)> Collector = 601
-    <Attributes.Domain(Domain.Heating)> Small_Diameter_Collector
-    <Attributes.Domain(Domain.Heating)> Shunt_Manifold
-    <Attributes.Domain(Domain.Heating)> PVC_Pipe
-    <Attributes.Domain(Domain.Heating)> PERT_Pipe
-    <Attributes.Domain(Domain.Heating)> PP_R_Pipe
-    <Attributes.Domain(Domain.Heating)> measurement_grp_Polyethylene_pipe
-    <Attributes.Domain(Domain.AirConditioning)> diffuser_model_wsp_filter
-    <Attributes.Domain(Domain.AirConditioning)> diffuser_model_wfp_filter
-    <Attributes.Domain(Domain.Heating)> well_pump
-    <Attributes.Domain(Domain.Heating)> pool_pump
+    <Attributes.Domain(Domain.Heating)> Small_Diameter_Collector = 601
+    <Attributes.Domain(Domain.Heating)> PP_R_Pipe = 605
+    <Attributes.Domain(Domain.AirConditioning)> diffuser_model_wsp_filter = 607
+    <Attributes.Domain(Domain.Heating)> pool_pump = 611
     <Attributes.Domain(Domain.AirConditioning)> Cooler
     <Attributes.Domain(Domain.Heating)> drainage_pool
     <Attributes.Domain(Domain.Heating)> exploitation_control_pool
@@ -284,6 +278,15 @@ Public Enum Categories
     <Attributes.Domain(Domain.Heating)> Renovation
 
     ''' <summary>Other names the heating code uses for the categories above.</summary>
+    ''' The heating manager's list of categories (ProductCategories) names the catalogue
+    ''' categories whose tables the project keeps (GetProductTables) by these names.
+    Collector = BoilerRoomManifolds
+    Shunt_Manifold = CustomMadeManifolds
+    PVC_Pipe = RigidPipes
+    PERT_Pipe = FlexiblePipes
+    measurement_grp_Polyethylene_pipe = FlexibleDucts
+    diffuser_model_wfp_filter = RectangularDucts
+    well_pump = CirculatorPumps
     Radiator = Radiators
     Panel = Radiators
     Boiler = HeatingBoilers
