@@ -22,7 +22,7 @@ Namespace Tests
 
     <TestMethod>
     Public Sub PipingModels()
-        Dim libProductsPanel = New VelmeMex.Products.UI.pnlLibProducts({VelmeMex.Products.Categories.Pipes}, "")
+        Dim libProductsPanel = New VelmeMex.Products.UI.pnlLibProducts({VelmeMex.Products.Categories.RigidPipes}, "")
         Dim modelsPanel = New Products.UI.pnlPipingModels(libProductsPanel)
     End Sub
 

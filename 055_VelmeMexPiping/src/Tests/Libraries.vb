@@ -15,7 +15,7 @@ Namespace Tests
     Public Sub OpenCirculatorPumps()
         ' Ignored. Reads the cached circulator pump library and expects more than 290 models
         ' across all its tables.
-        Dim [lib] = VelmeMex.Products.Manager.Instance.GetCachedLibrary(Categories.Pumps_Circulator)
+        Dim [lib] = VelmeMex.Products.Manager.Instance.GetCachedLibrary(Categories.CirculatorPumps, VelmeMex.Libraries.LibraryType.Standard)
         Dim models = [lib].Tables.SelectMany(Function(t) t.Models).ToList
         Assert.IsTrue(models.Count > 290)
     End Sub

@@ -10,7 +10,7 @@ Namespace Tests
 Public Class PipingSystems
     <ClassInitializeAttribute()>
     Public Shared Sub Initialize(ByVal tc As TestContext)
-        Tests.TestBed.Initialize(tc, True)
+        VelmeMex.Tests.TestBed.Initialize(tc, True)
     End Sub
 
     <TestInitialize()>
@@ -43,12 +43,12 @@ Public Class PipingSystems
         Assert.AreEqual(0, errors.Count)
 
         Dim fullpathTemp = Path.GetTempFileName
-        Abbreviations.project.Save(fullpathTemp)
-        Tests.TestBed.Current.project.Unlock()
+        VelmeMex.Tests.Abbreviations.project.Save(fullpathTemp)
+        VelmeMex.Tests.TestBed.Current.project.Unlock()
         ' This starts at a value other than Ok, so the assert below passes only if OpenProject
         ' sets the result to Ok.
         Dim opResult = Project.OpenProjectResult.OtherInstanceLocked
-        Tests.TestBed.Current.OpenProject(fullpathTemp, opResult)
+        VelmeMex.Tests.TestBed.Current.OpenProject(fullpathTemp, opResult)
         Assert.AreEqual(Project.OpenProjectResult.Ok, opResult)
 
     End Sub
