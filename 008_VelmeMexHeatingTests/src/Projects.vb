@@ -38,7 +38,7 @@ Public Class Projects
     ''' than New Version(1, 0, 0, 0).
     ''' </summary>
     <TestMethod> Public Sub ProjectNeedsUpdate_If_Version_Is_1_0_0_0()
-        Assert.IsTrue(TestBed.Current.mainForm.Project.ProjectNeedsUpgrade(New Version(1, 0)))
+        Assert.IsTrue(TestBed.Current.mainForm.Project.ProjectNeedsUpgrade(New System.Version(1, 0)))
     End Sub
 
     ''' <summary>
@@ -69,7 +69,7 @@ Public Class Projects
     ''' </summary>
     <TestMethod> Public Sub OpenSampleProjects()
         Dim ProjectDirectory = New DirectoryInfo(
-            Path.Combine(TestBed.ExecutingFolder.FullName, "Sample_Projects\"))
+            Path.Combine(TestBed.ExecutingFolder.FullName, "sample_projects"))
         Dim FileInfos = ProjectDirectory.GetFiles("*.heatingproj").ToList()
         ' Requires at least three sample files, so an empty or missing sample folder fails
         ' here instead of passing with no iterations.
@@ -103,7 +103,7 @@ Public Class Projects
     ''' an Ok result.
     ''' </summary>
     <TestMethod> Public Sub ProjectThatContainsBadPipeRoutes()
-        Dim file = IO.Path.Combine(TestBed.ExecutingFolder.FullName, "TestProjects\Failing\bad-pipe-routes.heatingproj")
+        Dim file = Path.Combine(TestBed.ExecutingFolder.FullName, "TestProjects", "Failing", "bad-pipe-routes.heatingproj")
         Dim result = Project.OpenProjectResult.UnknownFilePath
         Dim loadedProject = New HeatingProject(file, result)
         Assert.AreEqual(Project.OpenProjectResult.Ok, result)
@@ -114,10 +114,10 @@ Public Class Projects
     ''' in the building elements.
     ''' </summary>
     <TestMethod> Public Sub CirculatorPumps_StillLoadSuccessfully_AfterMovingThemIntoPiping()
-        Dim file = IO.Path.Combine(TestBed.ExecutingFolder.FullName, "TestProjects\circulator-pump.heatingproj")
+        Dim file = Path.Combine(TestBed.ExecutingFolder.FullName, "TestProjects", "circulator-pump.heatingproj")
         Dim result = Project.OpenProjectResult.UnknownFilePath
         Dim loadedProject = New HeatingProject(file, result)
-        Assert.AreEqual(1, loadedProject.Building.Elements.OfType(Of Piping.Elements.Pump)().Count)
+        Assert.AreEqual(1, loadedProject.Building.Elements.OfType(Of VelmeMex.Piping.Elements.Pump)().Count)
     End Sub
 
 #Region "GUI-tests"
@@ -516,7 +516,7 @@ Pipe Accessories
     ''' no import throws, and an empty folder passes with no imports.
     ''' </summary>
     <TestMethod> Public Sub OpenIFC()
-        Dim ProjectDirectory = New DirectoryInfo(Path.Combine(TestBed.ExecutingFolder.FullName, "IFCFiles\"))
+        Dim ProjectDirectory = New DirectoryInfo(Path.Combine(TestBed.ExecutingFolder.FullName, "IFCFiles"))
         Dim ifcFiles = ProjectDirectory.GetFiles("*.ifc").ToList
         For Each ifcFile In ifcFiles
             Dim prj = CType(Application.Current, FormsApplication).GetNewProject(False)
@@ -529,10 +529,10 @@ Pipe Accessories
     ''' counts, flat names and room ownership.
     ''' </summary>
     <TestMethod> Public Sub ImportBuildingFromPlumbing()
-        Dim file1 = IO.Path.Combine(TestBed.ExecutingFolder.FullName, "TestProjects\flats-rooms.plumbproj")
+        Dim file1 = Path.Combine(TestBed.ExecutingFolder.FullName, "TestProjects", "flats-rooms.plumbproj")
         ' The building gets its own Units object before the import.
         Dim building = New Building With {.Units = New VelmeMex.Units}
-        Dim xtools = New HeatingExtraTools(prjh)
+        Dim xtools = New HeatingExtraTools(Abbreviations.prjh)
         Dim importer = New BuildingImporter(building, xtools.GetFlatManager())
         importer.ImportFromFile(file1)
         ' The file holds three flats and six rooms; the room counts below, 3 + 2 + 1 = 6, must

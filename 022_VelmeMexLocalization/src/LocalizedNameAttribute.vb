@@ -122,7 +122,7 @@ Public Class LocalizedNameAttribute
     Public Overloads Shared Function CollectAllFromThePropertiesOf(obj As Object, language As Languages, Optional keyPrefix As String = "") As Dictionary(Of String, String)
         Dim res = New Dictionary(Of String, String)
 
-        For Each pInfo As PropertyInfo In obj.GetProperties 
+        For Each pInfo As PropertyInfo In obj.GetType.GetProperties 
             Dim name As String = pInfo.Name
             Dim nameWithPrefix As String = keyPrefix & name
 

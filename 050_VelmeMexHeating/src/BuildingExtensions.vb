@@ -11,12 +11,14 @@ Public Module BuildingExtensions
     ''' The query is lazy and runs again on each enumeration. A building with no riser pipes gives
     ''' an empty sequence.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Function GetRiserPipes(building As Building) As IEnumerable(Of ConnectionPipe)
         Return building.Elements.
                 OfType(Of ConnectionPipe)().
                 Where(Function(pipe) pipe.IsRiser)
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Function GetRiserPipesTabulated(building As Building) As String
         Return New TSystem.Text.Table(Of ConnectionPipe)(GetRiserPipes(building), "Name", "HeightSpan").Stringify()
     End Function

@@ -280,7 +280,7 @@ Public Class CoolingLoadPanel
                 ' the grid, so the test proves AddRow changed the room's collection.
                 Dim rowCount = row.Value(prjh.Rooms().Single)
 #Disable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
-                ClickRibbonButton("AddRow")
+                VelmeMex.Tests.Abbreviations.ClickRibbonButton("AddRow")
 #Enable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
                 ' Exactly one row per click. The next panel is checked against its own freshly
                 ' read count, so rows added earlier in the loop do not interfere.
@@ -315,7 +315,7 @@ Public Class CoolingLoadPanel
                     SelectGridRows("GridRoom" & row.Key, Function(r) True)
                     Assert.IsTrue(GetToolEnabledState("SubtractRow"))
 #Disable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
-                    ClickRibbonButton("SubtractRow")
+                    VelmeMex.Tests.Abbreviations.ClickRibbonButton("SubtractRow")
 #Enable Warning BC42016 ' Μετατροπή από το "EventHandler" στο "Integer"
                     Assert.AreEqual(rowCount - 1, row.Value(prjh.Rooms().Single))
                 End If

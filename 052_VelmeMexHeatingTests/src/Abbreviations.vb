@@ -3,7 +3,7 @@ Imports VelmeMex.Geometry
 Imports VelmeMex.Architectural.Tests.Abbreviations
 Imports VelmeMex.Tests.Abbreviations
 
-Namespace Tests
+Namespace Global.VelmeMex.Heating.Tests
     ''' <summary>
     ''' Shared helpers that drive the editor through ribbon tools and clicks. Each Add* helper
     ''' returns the last item in bld.Elements, so it relies on the click appending exactly one
@@ -26,14 +26,14 @@ Namespace Tests
             Return CType(bld.Elements.Last, Elements.HeatPump)
         End Function
 
-        Public Shared Function AddManifold(x As Double, y As Double) As Piping.Elements.Manifold
+        Public Shared Function AddManifold(x As Double, y As Double) As VelmeMex.Piping.Elements.Manifold
             Return AddManifold(New Point(x, y, 0, -1, -1))
         End Function
 
-        Public Shared Function AddManifold(Optional point As Point = Nothing) As Piping.Elements.Manifold
+        Public Shared Function AddManifold(Optional point As Point = Nothing) As VelmeMex.Piping.Elements.Manifold
             ClickTool("Manifold")
             pnl.Editor2dClick(point, MouseButtons.Left, Keys.None)
-            Return CType(bld.Elements.Last, Piping.Elements.Manifold)
+            Return CType(bld.Elements.Last, VelmeMex.Piping.Elements.Manifold)
         End Function
 
         Public Shared Function AddBufferTank(x As Double, y As Double) As Elements.BufferTank
@@ -62,7 +62,7 @@ Namespace Tests
             Return CType(bld.Elements.Last, Elements.Radiator)
         End Function
 
-        Public Shared Function ClickSinglePipeTool(Optional elevationType As Piping.Tools.PipeElevationType = Piping.Tools.PipeElevationType.Manual, Optional pipingSystemToSelect As Piping.PipingSystem = Nothing) As Tools.PipeTool
+        Public Shared Function ClickSinglePipeTool(Optional elevationType As VelmeMex.Piping.Tools.PipeElevationType = VelmeMex.Piping.Tools.PipeElevationType.Manual, Optional pipingSystemToSelect As VelmeMex.Piping.PipingSystem = Nothing) As Tools.PipeTool
             ClickTool("LoopPipe")
             ' The pipe tool is activated first so the piping system choice applies to it.
             If pipingSystemToSelect IsNot Nothing Then ClickSelectRibbonComboItem("PipingSystem", pipingSystemToSelect)
@@ -70,13 +70,13 @@ Namespace Tests
             ' The button is clicked only when the mode differs. Any requested value other than
             ' Manual maps to the auto button.
             If Not tool.ElevationType = elevationType Then
-                Dim buttonKey = If(elevationType = Piping.Tools.PipeElevationType.Manual, "pipeelevationmanual", "pipeelevationauto")
+                Dim buttonKey = If(elevationType = VelmeMex.Piping.Tools.PipeElevationType.Manual, "pipeelevationmanual", "pipeelevationauto")
                 ClickRibbonButton(buttonKey)
             End If
             Return tool
         End Function
 
-        Public Shared Sub ConnectDiffuserToSpigot(diffuser As Elements.AirDiffuser, spigot As Piping.Products.ConnectionPort)
+        Public Shared Sub ConnectDiffuserToSpigot(diffuser As Elements.AirDiffuser, spigot As VelmeMex.Piping.Products.ConnectionPort)
             ClickTool("FlexibleAirDuct")
             ' The diffuser needs at least one pipe link. With none, FirstOrDefault gives Nothing
             ' and reading FinalPort throws.
@@ -171,5 +171,93 @@ Namespace Tests
             ClearBuilding()
             prjh.ClearAllElements()
         End Sub
+
+#Region "Program, panel and clicks"
+        ' The heating tests reach the test bed, the building model panel and its clicks through this
+        ' class too (Abbreviations.frm, Tests.Abbreviations.Click ...): these hand on to
+        ' VelmeMex.Tests.Abbreviations and VelmeMex.Architectural.Tests.Abbreviations.
+
+        Public Shared ReadOnly Property frm As VelmeMex.Applications.MainForms.frmProjectMain
+            Get
+                Return VelmeMex.Tests.Abbreviations.frm
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property pnl As VelmeMex.Architectural.UI.pnlBuildingModel
+            Get
+                Return VelmeMex.Architectural.Tests.Abbreviations.pnl
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Starts from a new project, as the test bed's Reset does.
+        ''' </summary>
+        Public Shared Sub Reset()
+            VelmeMex.Tests.Abbreviations.Reset()
+        End Sub
+
+        Public Shared Sub ClearBuilding()
+            VelmeMex.Architectural.Tests.Abbreviations.ClearBuilding()
+        End Sub
+
+        Public Shared Sub ClickRibbonButton(key As String)
+            VelmeMex.Tests.Abbreviations.ClickRibbonButton(key)
+        End Sub
+
+        Public Shared Sub Click(x As Double, y As Double)
+            VelmeMex.Architectural.Tests.Abbreviations.Click(x, y)
+        End Sub
+
+        Public Shared Sub Click(point As Point, Optional modifierKeys As Keys = Keys.None)
+            VelmeMex.Architectural.Tests.Abbreviations.Click(point, modifierKeys)
+        End Sub
+
+        Public Shared Sub Click(ParamArray points As Point())
+            VelmeMex.Architectural.Tests.Abbreviations.Click(points)
+        End Sub
+
+        Public Shared Function TestActionDraw(point As Point) As VelmeMex.Architectural.Tools.ActionDrawResult
+            Return VelmeMex.Architectural.Tests.Abbreviations.TestActionDraw(point)
+        End Function
+
+        Public Shared ReadOnly Property bld As VelmeMex.Architectural.Elements.Building
+            Get
+                Return VelmeMex.Architectural.Tests.Abbreviations.bld
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property LastElement As VelmeMex.Architectural.Elements.Element
+            Get
+                Return VelmeMex.Architectural.Tests.Abbreviations.LastElement
+            End Get
+        End Property
+
+        Public Shared Sub ClickBuildingModelRibbonTab()
+            VelmeMex.Architectural.Tests.Abbreviations.ClickBuildingModelRibbonTab()
+        End Sub
+
+        Public Shared Function ClickArrowTool() As VelmeMex.Architectural.Tools.ArrowTool
+            Return VelmeMex.Architectural.Tests.Abbreviations.ClickArrowTool()
+        End Function
+
+        ''' <summary>
+        ''' One click at each {x, y} pair, in order.
+        ''' </summary>
+        Public Shared Sub Click(ParamArray coordinates As Double()())
+            VelmeMex.Architectural.Tests.Abbreviations.Click(coordinates)
+        End Sub
+
+        Public Shared Sub ClickBoxPoints(x As Double, y As Double, width As Double, height As Double,
+                                         Optional offset As Boolean = True, Optional connect As Boolean = True)
+            VelmeMex.Architectural.Tests.Abbreviations.ClickBoxPoints(x, y, width, height, offset, connect)
+        End Sub
+
+        ''' <summary>
+        ''' Fails unless the two values differ by less than delta (a thousandth unless told).
+        ''' </summary>
+        Public Shared Sub AssertDoublesAreEqual(expected As Double, actual As Double, Optional delta As Double = 0.001)
+            VelmeMex.Tests.Util.AssertDoublesAreEqual(expected, actual, delta)
+        End Sub
+#End Region
     End Class
 End Namespace

@@ -47,7 +47,7 @@ Imports VelmeMex.Heating.Fluids
         Dim manifold = AddManifold(Point.Zero)
         Dim unconnectedPoint = manifold.
             GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).
-            First(Function(p As ConnectionPoint) p.ElementType = Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
+            First(Function(p As ConnectionPoint) p.ElementType = VelmeMex.Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
 
         ClickDoublePipeTool()
         Click(unconnectedPoint)
@@ -78,8 +78,8 @@ Imports VelmeMex.Heating.Fluids
                         bld.TakeSnapshot.ElementNames)
 
         Assert.AreEqual("(P1-P6), (P2-), (P3-P4), (P4-P3), (P5-), (P6-P1), (P7-P11), (P8-P12), (P9-P10), (P10-P9), (P11-P7), (P12-P8)",
-                        String.Join(", ", bld.Elements.OfType(Of Piping.Elements.ConnectionPipe)().
-                                    Select(Function(p As Piping.Elements.ConnectionPipe) $"({p}-{p.GetTwinPipe})")))
+                        String.Join(", ", bld.Elements.OfType(Of VelmeMex.Piping.Elements.ConnectionPipe)().
+                                    Select(Function(p As VelmeMex.Piping.Elements.ConnectionPipe) $"({p}-{p.GetTwinPipe})")))
 
 
     End Sub
@@ -94,7 +94,7 @@ Imports VelmeMex.Heating.Fluids
         ' coordinates depend on which port this is.
         Dim unconnectedPoint = manifold.
             GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).
-            First(Function(p As ConnectionPoint) p.ElementType = Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
+            First(Function(p As ConnectionPoint) p.ElementType = VelmeMex.Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
 
         ClickDoublePipeTool()
         Click(unconnectedPoint)
@@ -191,7 +191,7 @@ Imports VelmeMex.Heating.Fluids
         ' Same port choice as in the simple split; the expected coordinates depend on it.
         Dim unconnectedPoint = manifold.
             GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).
-            First(Function(p As ConnectionPoint) p.ElementType = Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
+            First(Function(p As ConnectionPoint) p.ElementType = VelmeMex.Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
 
         ClickDoublePipeTool()
         Click(unconnectedPoint)
@@ -298,7 +298,7 @@ Imports VelmeMex.Heating.Fluids
             ToList
 
         Dim unconnectedPoint = unconnectedPoints.
-            First(Function(p As ConnectionPoint) p.ElementType = Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
+            First(Function(p As ConnectionPoint) p.ElementType = VelmeMex.Piping.Products.ConnectionPort.ConnectionTypes.DoublePipe)
 
         ' This is the baseline with only the manifold, compared again after the delete below.
         Dim initialSnapshot = prjh.TakeSnapshot.ToString
@@ -316,7 +316,7 @@ Imports VelmeMex.Heating.Fluids
         Assert.AreEqual(HangingPipeExpectedSnapshot, finalSnapshot)
 
         ClickArrowTool()
-        Dim supplyPipe = bld.GetElement(Of Piping.Elements.ConnectionPipe)("P3")
+        Dim supplyPipe = bld.GetElement(Of VelmeMex.Piping.Elements.ConnectionPipe)("P3")
         Click(supplyPipe.Polyline.FirstSegment.MidPoint)
         ' Checks that the click hit the pipe, so a missed selection fails here rather than as a
         ' snapshot mismatch after the delete.

@@ -299,7 +299,7 @@ Public Class GasBoilerManualG
         Dim cp As ConnectionPoint
         ' Single throws unless the boiler has exactly one free connection point, so the double
         ' pipe always starts from that point.
-        cp = boiler.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Free).Single
+        cp = boiler.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Paired).Single
         ' Each click adds a vertex: start at the boiler point, go 5 up, then 5 right, then end
         ' at the manifold point. The vertex coordinates and lengths in the expected text
         ' follow from this route.
@@ -308,7 +308,7 @@ Public Class GasBoilerManualG
         Click(cp.PolarUp(5).PolarRight(5), Keys.None)
 
         Dim mnfcps As List(Of ConnectionPoint)
-        mnfcps = mnf.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Free).ToList
+        mnfcps = mnf.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Paired).ToList
 
         Dim mnfcp1 As ConnectionPoint
         ' First throws if the manifold has no free male point. If it has several, the first in
@@ -322,8 +322,8 @@ Public Class GasBoilerManualG
         Assert.AreEqual("GB1, MNF1, F1, P1, F2, P2, F3, P3, F4, P4, F5, P5, F6, P6, F7, P7, P8, F8, P9, F9, P10, F10, P11, F11, P12, F12, P13, F13, P14, F14, P15, P16", bld.TakeSnapshot.ElementNames)
 
         'Check pipes
-        Dim pipes As List(Of ConnectionPipe)
-        pipes = bld.Elements.OfType(Of ConnectionPipe).ToList
+        Dim pipes As List(Of VelmeMex.Piping.Elements.ConnectionPipe)
+        pipes = bld.Elements.OfType(Of VelmeMex.Piping.Elements.ConnectionPipe).ToList
         ' Enumerable.All returns True on an empty list, so this line alone would pass if no
         ' pipes existed. The name assertion above guarantees that pipes do exist. Every pipe,
         ' supply and return, must carry exactly the 3.0 set on the manifold, and the values
@@ -331,8 +331,8 @@ Public Class GasBoilerManualG
         Assert.IsTrue(pipes.All(Function(pipe) pipe.PipeRoute.G = 3.0))
 
         'check property grids
-        Dim pipeP10 As ConnectionPipe
-        pipeP10 = bld.GetElement(Of ConnectionPipe)("P10")
+        Dim pipeP10 As VelmeMex.Piping.Elements.ConnectionPipe
+        pipeP10 = bld.GetElement(Of VelmeMex.Piping.Elements.ConnectionPipe)("P10")
 
         ClickArrowTool()
         ' Selecting P10 makes it the element whose property grid is read next.

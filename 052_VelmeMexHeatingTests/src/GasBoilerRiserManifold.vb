@@ -69,19 +69,19 @@ Imports VelmeMex.Tests
 
         ' Check G's
         Assert.AreEqual("P3, P4, P5, P6, P7, P8, P9, P10, P11, P12, P13, P14, P15, P16, P17, P19, P20, P21, P22, P23, P24, P25, P26, P27",
-            String.Join(", ", (From pipe As ConnectionPipe In bld.Elements.OfType(Of ConnectionPipe)()
+            String.Join(", ", (From pipe As VelmeMex.Piping.Elements.ConnectionPipe In bld.Elements.OfType(Of VelmeMex.Piping.Elements.ConnectionPipe)()
                                Where pipe.PipeRoute.G = 3
                                Select pipe.Name)))
         ' Together the two lists name P1 to P28 once each, so a pipe with any other G appears in
         ' neither.
         Assert.AreEqual("P1, P2, P18, P28",
-            String.Join(", ", (From pipe As ConnectionPipe In bld.Elements.OfType(Of ConnectionPipe)()
+            String.Join(", ", (From pipe As VelmeMex.Piping.Elements.ConnectionPipe In bld.Elements.OfType(Of VelmeMex.Piping.Elements.ConnectionPipe)()
                                Where pipe.PipeRoute.G = 0
                                Select pipe.Name)))
 
 
         ' Calculate pressure drop of a pipe
-        Dim pp = bld.GetElement(Of ConnectionPipe)("P20")
+        Dim pp = bld.GetElement(Of VelmeMex.Piping.Elements.ConnectionPipe)("P20")
         ' The route is calculated first so that the values checked below come from this run.
         pp.PipeRoute.Calculate()
         ClickArrowTool()
@@ -130,7 +130,7 @@ Imports VelmeMex.Tests
         Click(0, 0)
 
         Dim bo = bld.GetElement(Of GasBoiler)("GB1")
-        Dim cp1 = bo.GetConnectionPoints(ConnectionPoint.Status.Slave, ConnectionPoint.Pairing.Dynamic).Single
+        Dim cp1 = bo.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).Single
         Return cp1
 
     End Function
@@ -145,7 +145,7 @@ Imports VelmeMex.Tests
         bld.ActiveFloor = bld.Floors.First
         ClickTool("RiserColumn")
         Click(5, 5)
-        Dim pipes = (From pipe In bld.Elements.OfType(Of ConnectionPipe)()
+        Dim pipes = (From pipe In bld.Elements.OfType(Of VelmeMex.Piping.Elements.ConnectionPipe)()
                      Where pipe.RiserColumn IsNot Nothing).ToList
         Dim cp1 = pipes(0).Polyline.FirstSegment.MidPoint
         Dim cp2 = pipes(1).Polyline.FirstSegment.MidPoint
@@ -173,7 +173,7 @@ Imports VelmeMex.Tests
         Assert.AreEqual(3.0, mnf.G)
 
         ' Get a connection point to be connected
-        Dim cp1 = (From p In mnf.GetConnectionPoints(ConnectionPoint.Status.Slave, ConnectionPoint.Pairing.Dynamic)
+        Dim cp1 = (From p In mnf.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired)
                    Where p.ElementType = Global.VelmeMex.Piping.Products.ConnectionPort.ConnectionTypes.G).First
         Return cp1
 

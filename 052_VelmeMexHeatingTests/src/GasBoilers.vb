@@ -26,7 +26,7 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         Click(0, 0)
         Assert.AreEqual("GB1", bld.TakeSnapshot.ElementNames)
         Dim egb As GasBoiler = bld.Elements.Last
-        Dim gb_cps = egb.GetConnectionPoints(ConnectionPoint.Status.Any, ConnectionPoint.Pairing.Unpaired)
+        Dim gb_cps = egb.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Single)
         Assert.AreEqual(1, gb_cps.Count)
 
         '' Loop pipe has anchor point
@@ -49,7 +49,7 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         ClickTool("WallhungBoiler")
         Click(0, 0)
         Dim egb As GasBoiler = bld.Elements.Last
-        Dim gb_cps = egb.GetConnectionPoints(ConnectionPoint.Status.Any, ConnectionPoint.Pairing.Unpaired)
+        Dim gb_cps = egb.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Single)
 
         '' Start connection with a double pipe
         ClickTool("DoublePipe")

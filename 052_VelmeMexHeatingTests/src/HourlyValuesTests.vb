@@ -19,7 +19,7 @@ Imports VelmeMex.Tests
         ' A base of 1 with multipliers 1..24 should give hour i the value i + 1.
         Dim h As New Hourly24Values(1, GetMultiplierArray)
         For i = 0 To 23
-            Util.AssertDoublesAreEqual(i + 1, h.Array(i), 0.001)
+            VelmeMex.Tests.Util.AssertDoublesAreEqual(i + 1, h.Array(i), 0.001)
         Next
     End Sub
 

@@ -23,15 +23,15 @@ Imports VelmeMex.Tests
     <TestMethod()> Public Sub LibrariesLoadSuccessfully()
 
         ' These heating categories are left out of the load check.
-        Dim excluded = New List(Of Categories) From {Categories.OilBoiler, Categories.GasBoiler, Categories.HeatPump, Categories.SolarCollector, Categories.Chimney}
+        Dim excluded = New List(Of Categories) From {Categories.HeatingBoilers, Categories.GasBoiler, Categories.HeatPump, Categories.SolarCollectors, Categories.Other}
         Dim gcs2 = Manager.GetDomainCategories(Domain.Heating).Where(Function(c) Not excluded.Contains(c)).ToList
         ' A null library in either the default or the P_Calculated form fails the test.
         Dim h = Sub(c As Categories)
-                    Assert.IsNotNull(Manager.Instance.GetCachedLibrary(c))
+                    Assert.IsNotNull(Manager.Instance.GetCachedLibrary(c, Global.VelmeMex.Libraries.LibraryType.VelmeMex))
                     Assert.IsNotNull(Manager.Instance.GetCachedLibrary(c, Global.VelmeMex.Libraries.LibraryType.P_Calculated))
                 End Sub
         gcs2.ForEach(h)
-        Dim gcs3 = Manager.GetDomainCategories(Domain.DecentralizedGeneration).ToList
+        Dim gcs3 = Manager.GetDomainCategories(Domain.Electrical).ToList
         gcs3.ForEach(h)
 
     End Sub

@@ -5,14 +5,14 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
 Imports VelmeMex.Architectural.Tests.Abbreviations
 Imports VelmeMex.Tests.Abbreviations
 
-Namespace Tests
+Namespace Global.VelmeMex.Heating.Tests
     Public Class Macros
 
         ''' <summary>
         ''' Draws a 5 by 5 box of walls from the origin. It can add openings and slabs, then builds
         ''' a room from the wall corners.
         ''' </summary>
-        Public Shared Function BuildRoom(Optional addOpenings As Boolean = False, Optional addSlabs As Boolean = False) As Room
+        Public Shared Function BuildRoom(Optional addOpenings As Boolean = False, Optional addSlabs As Boolean = False) As Architectural.Elements.Room
 
             ClickWallTool()
             ClickBoxPoints(0, 0, 5.0, 5.0, True, True)
@@ -58,7 +58,7 @@ Namespace Tests
             ClickRibbonButton("SlabFloor")
             ' Set before the floor click so an overlap prompt answers AddDifference without
             ' waiting for input.
-            frmSlabOverlaps.MockedSelection = VelmeMex.Architectural.UI.frmSlabOverlaps.SlabOverlapActions.AddDifference
+            frmSlabOverlaps.MockedSelection = VelmeMex.Architectural.UI.frmSlabOverlaps.SlabOverlapActions.Cut
             Click(points.ToArray)
             ClickRibbonButton("SlabCeiling")
             Dim ceilingConstructionType = constructionTypes.First(Function(c) c.UmaxCategory = ConstructionType.UMaxRestrictionsCategory.AtticCeiling)

@@ -32,7 +32,7 @@ Imports vdObjects = VectorDraw.Professional.vdObjects
         Dim pipeLinkNames As String = String.Join(", ", mnf.PipeLinks.Select(Function(pl) pl.Name))
         Assert.AreEqual("MNF1.P1, MNF1.PR1, MNF1.P2, MNF1.PR2, MNF1.SR1, MNF1.S1, MNF1.SR2, MNF1.S2, MNF1.SR3, MNF1.S3, MNF1.SR4, MNF1.S4, MNF1.SR5, MNF1.S5, MNF1.SR6, MNF1.S6", pipeLinkNames)
 
-        Dim ptNames As String = String.Join(", ", mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Doublepipe).Select(Function(p) p.Name))
+        Dim ptNames As String = String.Join(", ", mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Paired).Select(Function(p) p.Name))
         ' Paired points always name the supply port first, even where the port order lists return
         ' first.
         Assert.AreEqual("P1 & PR1, P2 & PR2, S1 & SR1, S2 & SR2, S3 & SR3, S4 & SR4, S5 & SR5, S6 & SR6", ptNames)
@@ -49,9 +49,9 @@ Imports vdObjects = VectorDraw.Professional.vdObjects
         frmProjMain.ClickRibbonTab("TabModel")
         Dim pnl As Architectural.UI.pnlBuildingModel = TryCast(frmProjMain.FocusedPanel, Architectural.UI.pnlBuildingModel)
         frmProjMain.ClickRibbonButton("ManifoldTool")
-        pnl.Editor2dClick(Point.GetRandom(100, 100, 0), Windows.Forms.MouseButtons.Left, Windows.Forms.Keys.None)
+        pnl.Editor2dClick(Point.GetRandom(100, 100, 0), System.Windows.Forms.MouseButtons.Left, System.Windows.Forms.Keys.None)
         Dim mnf As Manifold = DirectCast(prjh.Building.Elements.Last, Manifold)
-        Dim pts As IEnumerable(Of ConnectionPoint) = mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Doublepipe)
+        Dim pts As IEnumerable(Of ConnectionPoint) = mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Paired)
 
         Assert.IsTrue(pts.All(Function(pt) pt.Z < 1))
     End Sub
@@ -93,7 +93,7 @@ Imports vdObjects = VectorDraw.Professional.vdObjects
     <TestMethod()> Public Sub ManifoldConnectionPoints()
         TestInitialize()
         Dim mnf As Manifold = AddManifold()
-        Dim pts As List(Of ConnectionPoint) = mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Doublepipe).ToList
+        Dim pts As List(Of ConnectionPoint) = mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Paired).ToList
         Assert.IsTrue(pts.All(Function(p) p.IsDoublePipePoint))
         Assert.IsTrue(pts.All(Function(p) p.IsSupplyReturnDoublePipePoint))
         ' Each supply and return pair yields one point, so the count equals the pair totals.
@@ -132,7 +132,7 @@ Imports vdObjects = VectorDraw.Professional.vdObjects
         TestInitialize()
         Dim mnf As Manifold = AddManifold(8, 8)
         ClickDoublePipeTool()
-        Dim outlets As List(Of ConnectionPoint) = mnf.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Doublepipe).
+        Dim outlets As List(Of ConnectionPoint) = mnf.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Paired).
             Where(Function(p) p.ElementType = ConnectionPort.ConnectionTypes.Outlet).ToList
         ' The expected link names below assume this default model with six outlet pairs.
         Assert.AreEqual("1"" x M18 /6", mnf.ModelName)
@@ -149,17 +149,17 @@ Imports vdObjects = VectorDraw.Professional.vdObjects
             y += 1
             ' Single fails if no point, or more than one, lies within 0.001 of the outlet in plan,
             ' so each outlet must map to exactly one point.
-            Dim conPt As ConnectionPoint = mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Doublepipe). _
+            Dim conPt As ConnectionPoint = mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Paired). _
                 Where(Function(p) p.Equals2D(outlet, 0.001)).Single
             Assert.IsTrue(conPt.IsConnected.Value)
             connectedPoints.Add(conPt)
             ' Only the outlets piped so far may report connected, so each new pipe must attach to
             ' its own outlet alone.
-            Assert.IsFalse(mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Doublepipe). _
+            Assert.IsFalse(mnf.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Paired). _
                 Where(Function(c) Not (connectedPoints.Any(Function(cp) c.Equals2D(cp, 0.001)))).ToList.Any(Function(p) p.IsConnected.Value))
         Next
         'In manifolds, although we bought an automatic model 1' x 6 M18, we end up with a 1' x 0:
-        Assert.IsFalse(mnf.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Doublepipe).
+        Assert.IsFalse(mnf.GetConnectionPoints(Nothing, ConnectionPoint.Pairing.Paired).
                 Where(Function(p) p.ElementType = ConnectionPort.ConnectionTypes.Outlet).ToList.Any)
         ' Each outlet's pipe link gains a pipe suffix, numbered in blocks of six per outlet:
         ' outlet 1 gives S1.P1 and SR1.P6, outlet 2 gives S2.P7 and SR2.P12.

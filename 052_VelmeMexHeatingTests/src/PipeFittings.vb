@@ -15,7 +15,7 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
 		'Add connection only from 1st to collector
 		Abbreviations.ClickDoublePipeTool()
 
-		Dim cpts_out As System.Collections.Generic.List(Of VelmeMex.Piping.Elements.ConnectionPoint) = hp.GetConnectionPoints(VelmeMex.Piping.Elements.ConnectionPoint.Status.AllExceptDefault, VelmeMex.Piping.Elements.ConnectionPoint.Pairing.Unpaired).ToList
+		Dim cpts_out As System.Collections.Generic.List(Of VelmeMex.Piping.Elements.ConnectionPoint) = hp.GetConnectionPoints(VelmeMex.Piping.Elements.ConnectionPoint.Status.Indifferent, VelmeMex.Piping.Elements.ConnectionPoint.Pairing.Single).ToList
 
 		' The route forms an L: it starts near the heat pump, goes up to y = 3, then across to
 		' the manifold placed at (3, 3).

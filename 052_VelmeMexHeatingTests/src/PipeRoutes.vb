@@ -47,7 +47,7 @@ Imports VelmeMex.Architectural.Tests
                         , bld.TakeSnapshot.ElementNames)
 
         'select pipe route
-        Dim cp As ConnectionPipe = bld.GetElement(Of ConnectionPipe)("P5")
+        Dim cp As VelmeMex.Piping.Elements.ConnectionPipe = bld.GetElement(Of VelmeMex.Piping.Elements.ConnectionPipe)("P5")
         ClickArrowTool()
         Click(cp.Polyline.FirstSegment.MidPoint, Keys.None)
         ' The route was drawn starting at the manifold and ending at the radiator, so From and To

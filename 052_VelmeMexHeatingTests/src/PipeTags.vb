@@ -22,12 +22,12 @@ Imports VelmeMex.Piping
     Public Sub PipesTagsDoNotCollideWithPipes()
 
         ' create manifold and radiators
-        Dim m As Piping.Elements.Manifold = AddManifold(0, 0)
+        Dim m As VelmeMex.Piping.Elements.Manifold = AddManifold(0, 0)
         Dim rad As Heating.Elements.Radiator = AddRadiator(2.0, 2.0)
 
         ' Tags must be visible. Otherwise TagTextVisible filters out every pipe and both lists
         ' below stay empty.
-        prjh.PipeSettings.PipeRouteTagEnum = Piping.PipeSettings.ProjectShowPipeRouteTag.Visible
+        prjh.PipeSettings.PipeRouteTagEnum = VelmeMex.Piping.PipeSettings.ProjectShowPipeRouteTag.ToAllPipeRoutes
 
         'connect manifold ports with Supply and Return pipes
         ' make and close pipe route
@@ -70,22 +70,22 @@ Imports VelmeMex.Piping
 
         ' create heat pump and manifold
         Dim wp As Heating.Elements.HeatPump = AddHeatPumpMono(Geometry.Point.Zero())
-        Dim m As Piping.Elements.Manifold = AddManifold(2, 2)
+        Dim m As VelmeMex.Piping.Elements.Manifold = AddManifold(2, 2)
 
         ' Without visible tags there are no tag outlines, and the IsFalse check below would pass
         ' without testing anything.
-        prjh.PipeSettings.PipeRouteTagEnum = Piping.PipeSettings.ProjectShowPipeRouteTag.Visible
+        prjh.PipeSettings.PipeRouteTagEnum = VelmeMex.Piping.PipeSettings.ProjectShowPipeRouteTag.ToAllPipeRoutes
 
         'connect manifold ports with Supply and Return pipes
         ' make and close pipe route
         ClickDoublePipeTool()
         ' A paired point is taken because the double pipe tool lays supply and return together.
-        Dim wp_co = wp.GetConnectionPoints(ConnectionPoint.Status.all, ConnectionPoint.Pairing.OnlyPaired).First
+        Dim wp_co = wp.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Paired).First
         Click(wp_co, Keys.None)
         ' This intermediate click 2 units up forces a bend, so the route gets a vertical run
         ' beside the heat pump.
         Click(wp_co.PolarUp(2.0), Keys.None)
-        Dim m_co = m.GetConnectionPoints(ConnectionPoint.Status.all, ConnectionPoint.Pairing.OnlyPaired).First
+        Dim m_co = m.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Paired).First
         Click(m_co, Keys.None)
 
         'check if all intersection points 
@@ -104,14 +104,14 @@ Imports VelmeMex.Piping
         Dim wp As Heating.Elements.HeatPump = AddHeatPumpMono(Geometry.Point.Zero())
         Dim bt As Heating.Elements.BufferTank = AddBufferTank(2, 2)
 
-        prjh.PipeSettings.PipeRouteTagEnum = Piping.PipeSettings.ProjectShowPipeRouteTag.Visible
+        prjh.PipeSettings.PipeRouteTagEnum = VelmeMex.Piping.PipeSettings.ProjectShowPipeRouteTag.ToAllPipeRoutes
 
         ' make and close pipe route
         ClickDoublePipeTool()
-        Dim wp_co = wp.GetConnectionPoints(ConnectionPoint.Status.all, ConnectionPoint.Pairing.OnlyPaired).First
+        Dim wp_co = wp.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Paired).First
         Click(wp_co, Keys.None)
         Click(wp_co.PolarUp(2.0), Keys.None)
-        Dim bt_co = bt.GetConnectionPoints(ConnectionPoint.Status.all, ConnectionPoint.Pairing.OnlyPaired).First
+        Dim bt_co = bt.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Paired).First
         Click(bt_co, Keys.None)
 
         'check if all intersection points 
@@ -133,7 +133,7 @@ Imports VelmeMex.Piping
         'connect manifold ports with Supply and Return pipes
 
         '   add manifold
-        Dim m As Piping.Elements.Manifold = AddManifold(0, 0)
+        Dim m As VelmeMex.Piping.Elements.Manifold = AddManifold(0, 0)
 
         ' make and close pipe route
         ClickDoublePipeTool()

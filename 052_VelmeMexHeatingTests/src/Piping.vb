@@ -88,13 +88,13 @@ Imports VectorDraw.Professional.vdObjects
 
         Assert.AreEqual(pipe, Architectural.Tests.Abbreviations.SelectedElement)
         ' Clicking one pipe must bring in its whole route: 12 pipes, counted regardless of fluid.
-        Assert.AreEqual(12, pipe.PipeRoute.GetPipes(PipeRunningFluid.Any).Count)
+        Assert.AreEqual(12, pipe.PipeRoute.GetPipes(PipeRunningFluid.Undefined).Count)
 
         Dim figs2 = pnl.Get2dSketchesOf(pipe)
         Dim drawFigures As New vdColor(System.Drawing.Color.FromArgb(&HFF, 0, &HFF))
         ' Only figures drawn in this pen colour are counted. The 57 matches the five clicks above
         ' and changes if the route or its fittings change.
-        Dim figurs = figs2(0).Figures.Where(Function(fig) fig.PenColor = drawFigures).ToList
+        Dim figurs = figs2(0).Figures.Where(Function(fig) fig.PenColor.SystemColor = drawFigures.SystemColor).ToList
         Assert.AreEqual(57, figurs.Count)
 
         ' The double pipe tool makes a single route, and both of its ends must be attached.
@@ -103,7 +103,7 @@ Imports VectorDraw.Professional.vdObjects
         Assert.IsNotNull(prjh.PipeRoutes(0).ToElement)
 
         'Delete the pipe
-        Architectural.Tests.Abbreviations.PressDeleteKey()
+        VelmeMex.Tests.Abbreviations.PressDeleteKey()
         ' Deleting the selection removes the whole route and every ConnectionPipe, not only the
         ' clicked pipe.
         Assert.AreEqual(0, prjh.PipeRoutes.Count)
@@ -275,7 +275,7 @@ Imports VectorDraw.Professional.vdObjects
         ' is clicked.
         Architectural.Tests.Abbreviations.Click(10, 10)
 
-        Dim cooledPipes = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().Where(Function(p) p.PipeFluid = PipeRunningFluid.Cooled)
+        Dim cooledPipes = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().Where(Function(p) p.PipeFluid = PipeRunningFluid.Cold)
         Dim cooledPipe = cooledPipes.OrderByDescending(Function(p) p.Length).First
         Dim cooledSegment = cooledPipe.Polyline.LineSegments.First
 
@@ -314,7 +314,7 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreEqual(warmPipe, Architectural.Tests.Abbreviations.SelectedElement)
 
         ' The supply pipe starts at Z = 0, so any elevation shows up as a change in its polyline.
-        Util.AssertDoublesAreEqual(0, CType(warmPipe.Polyline.Vertexes.First, Point).Z)
+        VelmeMex.Tests.Util.AssertDoublesAreEqual(0, CType(warmPipe.Polyline.Vertexes.First, Point).Z)
         ' A text snapshot of every pipe polyline, rounded to three decimals, taken before and
         ' after elevating.
         Dim before = String.Join(", ", Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().Select(Function(p) $"{p.Name}: {p.Polyline.DebugStringN3}"))
@@ -355,7 +355,7 @@ Imports VectorDraw.Professional.vdObjects
         ' Only points that are connected and paired are collected, from every element that accepts
         ' pipes.
         Dim allConnectionPoints As List(Of ConnectionPoint) = pipeConnectableElements.SelectMany(Function(pce) pce.GetConnectionPoints(ConnectionPoint.Status.Connected, ConnectionPoint.Pairing.Paired)).ToList
-        Dim connectionPointsOfSupply As List(Of ConnectionPoint) = allConnectionPoints.Where(Function(cp) cp.PipeFluid = PipeRunningFluid.Any).ToList
+        Dim connectionPointsOfSupply As List(Of ConnectionPoint) = allConnectionPoints.Where(Function(cp) cp.PipeFluid = PipeRunningFluid.Undefined).ToList
     End Sub
 
     <TestMethod> Public Sub ConnectionPointsForSinglePipe_AreInitializedCorrectly()
@@ -377,7 +377,7 @@ Imports VectorDraw.Professional.vdObjects
         frm.ClickRibbonButton("RadiatorTool")
         pnl.Editor2dClick(Point.GetRandom(100, 100, 0))
         Dim radiator = CType(Architectural.Tests.Abbreviations.bld.Elements.Last, Radiator)
-        Dim connectionPoints = radiator.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Paired)
+        Dim connectionPoints = radiator.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired)
 
         frm.ClickRibbonButton("LoopPipeTool")
 
@@ -396,7 +396,7 @@ Imports VectorDraw.Professional.vdObjects
         Dim modelConns = pipeTool.AnchorPoints.Cast(Of ConnectionPoint)
         ' All returns True on an empty sequence, so this also passes when the tool offers no
         ' anchor points.
-        Assert.IsTrue(modelConns.All(Function(p) p.FlowDirection = VelmeMex.Piping.Products.ModelConnection.Directions.GoingThrough AndAlso p.PipeFluid = PipeRunningFluid.Warm))
+        Assert.IsTrue(modelConns.All(Function(p) p.FlowDirection = VelmeMex.Piping.Products.ModelConnection.Directions.Outlet AndAlso p.PipeFluid = PipeRunningFluid.Warm))
     End Sub
 
     <TestMethod> Public Sub InvestigateSecondaryPorts_ElementPortIsNothing()
@@ -472,22 +472,22 @@ Imports VectorDraw.Professional.vdObjects
         ' Every pipe in the single-pipe loop is expected to carry the same G: RAD1's G / 1000 * 2.
         ' For example, a G of 60 gives 0.12.
         Dim g = CType(Architectural.Tests.Abbreviations.bld.Elements.Single(Function(e) e.Name = "RAD1"), Radiator).G / 1000 * 2
-        Util.AssertDoublesAreEqual(g, pipe1.PipeRoute.G)
+        VelmeMex.Tests.Util.AssertDoublesAreEqual(g, pipe1.PipeRoute.G)
 
         pnl.Editor2dClick(4.034, 4.872)
         Dim pipe2 = CType(Architectural.Tests.Abbreviations.bld.ActiveFloor.Selection.Item(0), Elements.ConnectionPipe)
         Assert.AreEqual("SP2", pipe2.Name)
-        Util.AssertDoublesAreEqual(g, pipe2.PipeRoute.G)
+        VelmeMex.Tests.Util.AssertDoublesAreEqual(g, pipe2.PipeRoute.G)
 
         ' This click is on the closing leg, so it selects SP4.
         pnl.Editor2dClick(2.561, 3.685)
         Dim pipe3 = CType(Architectural.Tests.Abbreviations.bld.ActiveFloor.Selection.Item(0), Elements.ConnectionPipe)
         Assert.AreEqual("SP4", pipe3.Name)
-        Util.AssertDoublesAreEqual(g, pipe3.PipeRoute.G)
+        VelmeMex.Tests.Util.AssertDoublesAreEqual(g, pipe3.PipeRoute.G)
 
         ' SP3 is looked up by name because no click targets it.
         Dim pipe4 = CType(Architectural.Tests.Abbreviations.bld.Elements.Single(Function(l) l.Name = "SP3"), Elements.ConnectionPipe)
-        Util.AssertDoublesAreEqual(g, pipe4.PipeRoute.G)
+        VelmeMex.Tests.Util.AssertDoublesAreEqual(g, pipe4.PipeRoute.G)
         ' The whole loop is one route.
         Assert.AreEqual(1, Abbreviations.prjh.PipeRoutes.Count)
 
@@ -549,7 +549,7 @@ Imports VectorDraw.Professional.vdObjects
         ' Each of its two runs gets a tee, so 2 tees in total.
         Architectural.Tests.Abbreviations.Click(rpt.GetProjection(middleLine))
         Dim s = Architectural.Tests.Abbreviations.bld.GetPipes.Tabulate
-        Dim fitS = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of PipeFitting)().Where(Function(fitting) fitting.AccessoryTable.Ways = PipeAccessoryTable.NoOfWaysAndShape.Tee).ToList
+        Dim fitS = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of PipeFitting)().Where(Function(fitting) fitting.AccessoryTable.Ways = PipeAccessoryTable.NoOfWaysAndShape.THREE_WAY).ToList
         Assert.AreEqual(2, fitS.Count)
     End Sub
 
@@ -579,7 +579,7 @@ Imports VectorDraw.Professional.vdObjects
                  Architectural.Tests.Abbreviations.Click(rpt.GetProjection(middleLine))
              End Sub)
 
-        Dim tees = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of PipeFitting)().Where(Function(fitting) fitting.AccessoryTable.Ways = PipeAccessoryTable.NoOfWaysAndShape.Tee).ToList
+        Dim tees = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of PipeFitting)().Where(Function(fitting) fitting.AccessoryTable.Ways = PipeAccessoryTable.NoOfWaysAndShape.THREE_WAY).ToList
         Dim points = tees.Select(Function(tee) tee.Point).ToList
         ' Each radiator adds one tee on the supply run and one on the return run: 4 × 2 = 8.
         Assert.AreEqual(8, tees.Count)
@@ -615,7 +615,7 @@ Imports VectorDraw.Professional.vdObjects
         ' The manifold stays on the first floor. The FloorBelow button then shows it while the new
         ' floor is active, so its ports can be clicked.
         Architectural.Tests.Abbreviations.AddFloor()
-        Architectural.Tests.Abbreviations.ClickRibbonButton("FloorBelow")
+        VelmeMex.Tests.Abbreviations.ClickRibbonButton("FloorBelow")
 
         Architectural.Tests.Abbreviations.ClickTool("FCU")
         Architectural.Tests.Abbreviations.Click(2.24, 4.402)
@@ -654,14 +654,14 @@ Imports VectorDraw.Professional.vdObjects
         ' 0.001.
         Assert.IsTrue(pipeToolAnchorPoints.All(Function(p) p.Equals3D(p.ConnectionVector.FromPoint, 0.001)))
 
-        Dim manifoldSupplyConnectionPoint = manifold.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Unpaired).First(Function(p) p.PipeFluid = PipeRunningFluid.Warm)
+        Dim manifoldSupplyConnectionPoint = manifold.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single).First(Function(p) p.PipeFluid = PipeRunningFluid.Warm)
         Architectural.Tests.Abbreviations.Click(manifoldSupplyConnectionPoint)
 
-        Dim radiatorConnectionPoint = radiator2.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Paired).ToList()
-        Dim radiatorDischargeConnectionPoint = radiator2.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Paired).Single(Function(p) p.ElementType = ConnectionPort.ConnectionTypes.Terminal)
+        Dim radiatorConnectionPoint = radiator2.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).ToList()
+        Dim radiatorDischargeConnectionPoint = radiator2.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).Single(Function(p) p.ElementType = ConnectionPort.ConnectionTypes.Terminal)
         Architectural.Tests.Abbreviations.Click(radiatorDischargeConnectionPoint)
 
-        Dim manifoldDischargeConnection = manifold.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Unpaired).First(Function(p) p.PipeFluid = PipeRunningFluid.Cooled)
+        Dim manifoldDischargeConnection = manifold.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single).First(Function(p) p.PipeFluid = PipeRunningFluid.Cold)
         Architectural.Tests.Abbreviations.Click(manifoldDischargeConnection)
 
         ' This is the radiator's discharge point plus floor1's elevation. No pipe top may reach
@@ -791,7 +791,7 @@ Imports VectorDraw.Professional.vdObjects
         Dim manifold = Abbreviations.AddManifold(0, 3)
 
         Dim pipeTool = Abbreviations.ClickSinglePipeTool(, Abbreviations.prjh.PipeSettings.DefaultFlexiblePipingSystem)
-        Dim manifoldColdConnectionPoint = manifold.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Unpaired).First(Function(p) p.PipeFluid = PipeRunningFluid.Warm AndAlso p.Port.ConnectionType = ConnectionPort.ConnectionTypes.Secondary)
+        Dim manifoldColdConnectionPoint = manifold.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single).First(Function(p) p.PipeFluid = PipeRunningFluid.Warm AndAlso p.Port.ConnectionType = ConnectionPort.ConnectionTypes.Secondary)
         Architectural.Tests.Abbreviations.AssertThatActionDrawFiguresContainSnapToPointFigures(manifoldColdConnectionPoint)
         Architectural.Tests.Abbreviations.Click(manifoldColdConnectionPoint)
 
@@ -800,7 +800,7 @@ Imports VectorDraw.Professional.vdObjects
         Architectural.Tests.Abbreviations.Click(manifoldColdConnectionPoint.PolarDown(1))
 
         ' The flexible pipe should result in a large number of polyline vertexes
-        Dim radiatorColdConnectionPoint = radiator.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Paired).Single()
+        Dim radiatorColdConnectionPoint = radiator.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).Single()
         Dim swrBefore = Architectural.Tests.Abbreviations.TestActionDraw(radiatorColdConnectionPoint)
         ' This is the preview while the cursor is over the radiator point. A flexible pipe is
         ' drawn as one polyline with more than 20 vertices. SingleOrDefault throws if there are
@@ -810,7 +810,7 @@ Imports VectorDraw.Professional.vdObjects
 
         Architectural.Tests.Abbreviations.Click(radiatorColdConnectionPoint)
 
-        Dim manifoldHotConnectionPoint = manifold.GetConnectionPoints(ConnectionPoint.Status.NotInitialized, ConnectionPoint.Pairing.Unpaired).First(Function(p) p.PipeFluid = PipeRunningFluid.Cooled AndAlso p.Port.ConnectionType = ConnectionPort.ConnectionTypes.Secondary)
+        Dim manifoldHotConnectionPoint = manifold.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single).First(Function(p) p.PipeFluid = PipeRunningFluid.Cold AndAlso p.Port.ConnectionType = ConnectionPort.ConnectionTypes.Secondary)
         Architectural.Tests.Abbreviations.Click(manifoldHotConnectionPoint)
 
         Dim pipes = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().ToList()
@@ -820,6 +820,6 @@ Imports VectorDraw.Professional.vdObjects
         Dim newPolylines = pipeDrawFigures.OfType(Of vdPolyline)().Where(Function(p) p.VertexList.Count > 20).SingleOrDefault
         Assert.IsNotNull(newPolylines)
         ' The committed flexible pipe is drawn in DarkRed.
-        Util.AssertColorsAreEqual(System.Drawing.Color.DarkRed, newPolylines.PenColor.SystemColor)
+        VelmeMex.Tests.Util.AssertColorsAreEqual(System.Drawing.Color.DarkRed, newPolylines.PenColor.SystemColor)
     End Sub
 End Class

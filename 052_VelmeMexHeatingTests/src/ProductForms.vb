@@ -53,7 +53,7 @@ Public Class ProductForms
         ' any single category fails the whole test. An empty category list makes it pass with
         ' nothing built.
         domainCategories.ForEach(Sub(c)
-                                     Dim f As New VelmeMex.Products.UI.frmSelectLibProducts(New VelmeMex.Units(), VelmeMex.Products.UI.frmSelectLibProducts.Modes.Browse, Application.Current.Language, c)
+                                     Dim f As New VelmeMex.Products.UI.frmSelectLibProducts(New VelmeMex.Units(), VelmeMex.Products.UI.frmSelectLibProducts.Modes.SelectTable, Application.Current.Language, c)
                                  End Sub)
     End Sub
 

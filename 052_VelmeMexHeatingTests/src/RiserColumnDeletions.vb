@@ -23,7 +23,7 @@ Public Class RiserColumnDeletions
     ''' </summary>
     <ClassInitialize>
     Public Shared Sub Init(testContext As TestContext)
-        Initialize(testContext, True)
+        TestBed.Initialize(testContext, True)
     End Sub
 
     <TestMethod>
@@ -37,7 +37,7 @@ Public Class RiserColumnDeletions
         Click(3, 3)
         Dim riser = prjh.RiserColumns.Last
         Dim newFloorRiserGreenPoint = manifold.GetFirstUnconnectedPrimaryPortsPairedPoint
-        Dim oldFloorRiserGreenPoint = riser.GetConnectionPoint(PipeRunningFluid.PrimaryOut)
+        Dim oldFloorRiserGreenPoint = riser.GetConnectionPoint(PipeRunningFluid.HeatingWaterSupply)
 
         ClickDoublePipeTool()
 
@@ -50,7 +50,7 @@ Public Class RiserColumnDeletions
         ' The query is deferred and runs only at First, after the arrow tool is active. First
         ' throws if no horizontal PrimaryOut pipe exists.
         Dim secondFloorshortestHorizontalPipe = From pipe As ConnectionPipe In bld.Elements.OfType(Of ConnectionPipe)
-                                                Where pipe.PipeFluid = PipeRunningFluid.PrimaryOut AndAlso pipe.IsHorizontal
+                                                Where pipe.PipeFluid = PipeRunningFluid.HeatingWaterSupply AndAlso pipe.IsHorizontal
                                                 Order By pipe.PolylineLength Descending
 
         ClickArrowTool()

@@ -69,7 +69,7 @@ Imports VectorDraw.Professional
         Dim tool As Tools.PipeTool = pnl.ActiveTool
         ' The riser tool starts in vertical mode, so the single click below yields vertical pipes
         ' rather than a horizontal run.
-        Assert.AreEqual(PipeTool.RiserDirections.Vertical, tool.RiserDirection)
+        Assert.AreEqual(PipeTool.RiserDirections.HotUpCoolDown, tool.RiserDirection)
 
         Click(0, 0)
 
@@ -114,7 +114,7 @@ Imports VectorDraw.Professional
         Assert.AreEqual(Drawing.Color.FromArgb(255, 255, 0, 0), p1.Color)
 
         '       2D sketch
-        Dim figures = p1.GetSketch(document, False, Sketcher2D.SketchType.Piping, Nothing).Figures
+        Dim figures = p1.GetSketch(document, False, Sketcher2D.SketchType.Normal, Nothing).Figures
         ' Every 2D figure takes the pipe's color, which is red for supply.
         Assert.IsTrue(figures.All(Function(f) f.PenColor.SystemColor = Drawing.Color.FromArgb(255, 255, 0, 0)))
 
@@ -125,7 +125,7 @@ Imports VectorDraw.Professional
 
         Dim upper As vdFigures.vdPolyface = figures3D.First
 
-        Dim upperGeometry As String = upper.GetPolyfaceDebugString
+        Dim upperGeometry As String = VelmeMex.vdUtil.Figures.GetPolyfaceDebugString(upper)
         ' Hexagonal tube body with 12 vertices, a ring of 6 at each end. The ring radius 0.014 is
         ' half the 28 mm outer diameter, e.g. x = -0.025 ± 0.012 and y = ±0.014 or ±0.007.
         Assert.AreEqual("(-0.025, -0.014, -0.500), (-0.013, -0.007, -0.500), (-0.013, 0.007, -0.500), (-0.025, 0.014, -0.500), (-0.037, 0.007, -0.500), (-0.037, -0.007, -0.500), (-0.025, -0.014, 5.967), (-0.013, -0.007, 5.967), (-0.013, 0.007, 5.967), (-0.025, 0.014, 5.967), (-0.037, 0.007, 5.967), (-0.037, -0.007, 5.967)", upperGeometry)
@@ -138,7 +138,7 @@ Imports VectorDraw.Professional
         Assert.AreEqual(Drawing.Color.FromArgb(255, 0, 0, 255), p2.Color)
 
         '       2D sketch
-        Dim figures2 = p2.GetSketch(document, False, Sketcher2D.SketchType.Piping, Nothing).Figures
+        Dim figures2 = p2.GetSketch(document, False, Sketcher2D.SketchType.Normal, Nothing).Figures
         Assert.IsTrue(figures2.All(Function(f) f.PenColor.SystemColor = Drawing.Color.FromArgb(255, 0, 0, 255)))
 
         polyline = p2.GetFinalPolyline3D(True, True).DebugStringN3
@@ -151,7 +151,7 @@ Imports VectorDraw.Professional
 
         Dim upper2 As vdFigures.vdPolyface = figures2_3D.First
 
-        Dim upper2Geometry As String = upper2.GetPolyfaceDebugString
+        Dim upper2Geometry As String = VelmeMex.vdUtil.Figures.GetPolyfaceDebugString(upper2)
         Assert.AreEqual("(0.025, -0.014, 5.967), (0.013, -0.007, 5.967), (0.013, 0.007, 5.967), (0.025, 0.014, 5.967), (0.037, 0.007, 5.967), (0.037, -0.007, 5.967), (0.025, -0.014, -0.500), (0.013, -0.007, -0.500), (0.013, 0.007, -0.500), (0.025, 0.014, -0.500), (0.037, 0.007, -0.500), (0.037, -0.007, -0.500)", upper2Geometry)
 
         ' The counts checked there assume the model holds only this riser's four end fittings.
@@ -160,10 +160,10 @@ Imports VectorDraw.Professional
 
     Private Sub AssertFittingSketches(document As vdObjects.vdDocument)
         '   Fittings' sketches
-        Dim fittings = bld.Elements.OfType(Of Piping.Elements.PipeFitting).ToList
+        Dim fittings = bld.Elements.OfType(Of VelmeMex.Piping.Elements.PipeFitting).ToList
 
         '       2D
-        Dim fittingSketches2D = fittings.Select(Function(f) f.GetSketch(document, False, Sketcher2D.SketchType.Piping, Nothing)).SelectMany(Function(s) s.Figures).ToList
+        Dim fittingSketches2D = fittings.Select(Function(f) f.GetSketch(document, False, Sketcher2D.SketchType.Normal, Nothing)).SelectMany(Function(s) s.Figures).ToList
         Assert.AreEqual(12, fittingSketches2D.Count)
 
         '       3D
@@ -273,7 +273,7 @@ Imports VectorDraw.Professional
         Dim hydronicTree As String = project.HydronicTree.GetTextualRepresentation
 
         fittings = bld.Elements.OfType(Of PipeFitting).ToList
-        Dim tees = fittings.Where(Function(fitting) fitting.AccessoryTable.Ways = Piping.Products.PipeAccessoryTable.NoOfWaysAndShape.Tee).ToList
+        Dim tees = fittings.Where(Function(fitting) fitting.AccessoryTable.Ways = VelmeMex.Piping.Products.PipeAccessoryTable.NoOfWaysAndShape.THREE_WAY).ToList
         ' One tee per riser pipe per floor: 2 × 3 = 6.
         Assert.AreEqual(6, tees.Count)
 
@@ -295,7 +295,7 @@ Imports VectorDraw.Professional
         ClickTool("RiserColumn")
 
         Dim tool As Tools.PipeTool = pnl.ActiveTool
-        Assert.AreEqual(PipeTool.RiserDirections.Vertical, tool.RiserDirection)
+        Assert.AreEqual(PipeTool.RiserDirections.HotUpCoolDown, tool.RiserDirection)
 
         Click(0, 0)
 

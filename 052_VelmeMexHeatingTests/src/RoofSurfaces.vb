@@ -17,7 +17,7 @@ Public Class RoofSurfaces
   ' ReSharper disable once UnusedParameter.Global
   <ClassInitialize()>
   Public Shared Sub Init(testContext As TestContext)
-    Initialize(testContext, True)
+    TestBed.Initialize(testContext, True)
   End Sub
 
   <TestInitialize()>
@@ -41,7 +41,7 @@ Public Class RoofSurfaces
     Click(2, 2)
 
     ' Add a roof
-    ClickRoofTool(RoofType.StraightSkeleton, RoofState.Normal)
+    ClickRoofTool(RoofType.Skeleton, RoofState.Open)
     ' The straight-skeleton roof takes only this one click inside the room. The single and
     ' double roofs below take more points.
     Click(2, 2)
@@ -131,7 +131,7 @@ Public Class RoofSurfaces
     Click(2, 2)
 
     ' Add a roof
-    ClickRoofTool(RoofType.Single, RoofState.Normal)
+    ClickRoofTool(RoofType.Single, RoofState.Open)
     Click(2, 2)
     ' Unlike the other roof shapes, walls 2 and 4 are not mirror images here (1.220 against
     ' 20.510), so swapping these points would move area between the two walls.
@@ -209,7 +209,7 @@ Public Class RoofSurfaces
     Click(2, 2)
 
     ' Add a roof
-    ClickRoofTool(RoofType.Double, RoofState.Normal)
+    ClickRoofTool(RoofType.Double, RoofState.Open)
     Click(2, 2)
     ' (0, 2.5) and (10, 2.5) run along the middle of the 5 m depth. This matches the two equal
     ' planes of 22.820 each, which again total 45.640.
@@ -315,7 +315,7 @@ Public Class RoofSurfaces
     Click(2, 2)
 
     ' Add a roof
-    ClickRoofTool(RoofType.StraightSkeleton, RoofState.Normal)
+    ClickRoofTool(RoofType.Skeleton, RoofState.Open)
     ' The roof sits on the top floor, so the wall spans below start above the lower storey.
     Click(2, 2)
 

@@ -23,7 +23,7 @@ Imports VelmeMex.Architectural.Tests
     ' room.
     Click(1, 1)
 
-    Dim selectedRoom = DirectCast(bld.ActiveFloor.Selection.Item(0), Room)
+    Dim selectedRoom = DirectCast(bld.ActiveFloor.Selection.Item(0), Architectural.Elements.Room)
     Dim originalFloorHeight = selectedRoom.Floor.NetHeight
 
     Assert.AreEqual(bld.ActiveFlat, selectedRoom.Flat)
@@ -46,7 +46,7 @@ Imports VelmeMex.Architectural.Tests
     ClickArrowTool()
     Click(1, 1)
 
-    Dim selectedRoom = DirectCast(bld.ActiveFloor.Selection.Item(0), Room)
+    Dim selectedRoom = DirectCast(bld.ActiveFloor.Selection.Item(0), Architectural.Elements.Room)
     Dim originalFloorHeight = selectedRoom.Floor.NetHeight
 
     Assert.AreEqual(bld.ActiveFlat, selectedRoom.Flat)

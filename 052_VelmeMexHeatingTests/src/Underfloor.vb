@@ -151,13 +151,13 @@ Public Class Underfloor
       ArchitecturalAbbreviations.Click({1, 1}, {1, 4}, {4, 4}, {4, 1}, {1, 1}, {1, 1.1})
       Dim floorCircuit As UnderfloorCircuit = CType(bld.Elements.Last, UnderfloorCircuit)
       ' Single throws unless the new circuit has exactly one free supply point.
-      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply).Single
+      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single).Single
 
       Dim mainManifold = HeatingAbbreviations.AddManifold(0, 0)
       ClickDoublePipeTool()
       ' Only a free supply point on the manifold's secondary ports can start the link, and the
       ' first one is used.
-      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
+      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
       ArchitecturalAbbreviations.Click(supplyPoint, Keys.None)
       ArchitecturalAbbreviations.Click(circuitSupplyPoint, Keys.None)
 
@@ -167,41 +167,41 @@ Public Class Underfloor
       floorCircuit.PipeRoute.ToElement = mainManifold
       floorCircuit.PipeRoute.Calculate()
 
-      Util.AssertDoublesAreEqual(9.0, floorCircuit.Area, 0.01)
-      Util.AssertDoublesAreEqual(0.1, floorCircuit.VA, 0.01)
-      Util.AssertDoublesAreEqual(90.31, floorCircuit.CircuitPipeLength, 0.01)
-      Util.AssertDoublesAreEqual(45.0, floorCircuit.thita_V, 0.01)
-      Util.AssertDoublesAreEqual(40.0, floorCircuit.thita_R, 0.01)
-      Util.AssertDoublesAreEqual(22.4, floorCircuit.D_THITA_H, 0.01)
-      Util.AssertDoublesAreEqual(29.0, floorCircuit.thita_Fmax, 0.01)
-      Util.AssertDoublesAreEqual(26.6, floorCircuit.thita_Fm, 0.01)
-      Util.AssertDoublesAreEqual(70.62, floorCircuit.q0t, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(9.0, floorCircuit.Area, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.1, floorCircuit.VA, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(90.31, floorCircuit.CircuitPipeLength, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(45.0, floorCircuit.thita_V, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(40.0, floorCircuit.thita_R, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(22.4, floorCircuit.D_THITA_H, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(29.0, floorCircuit.thita_Fmax, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(26.6, floorCircuit.thita_Fm, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(70.62, floorCircuit.q0t, 0.01)
       ' Q_OT is about q0t times Area: 70.62 * 9 = 635.58, within 0.1 of 635.6.
-      Util.AssertDoublesAreEqual(635.6, floorCircuit.Q_OT, 0.1)
-      Util.AssertDoublesAreEqual(154.8, floorCircuit.Q_U, 0.1)
-      Util.AssertDoublesAreEqual(39.7, floorCircuit.Q_A, 0.1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(635.6, floorCircuit.Q_OT, 0.1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(154.8, floorCircuit.Q_U, 0.1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(39.7, floorCircuit.Q_A, 0.1)
       ' Q_HK is the sum of the three parts: 635.6 + 154.8 + 39.7 = 830.1. In the five-point test
       ' Q_A is 0, so 635.6 + 154.8 = 790.4, which CInt turns into the asserted 790.
-      Util.AssertDoublesAreEqual(830.1, floorCircuit.Q_HK, 0.1)
-      Util.AssertDoublesAreEqual(142.6, floorCircuit.PipeRoute.G_loop, 0.1)
-      Util.AssertDoublesAreEqual(0.33, floorCircuit.PipeRoute.V, 0.05)
-      Util.AssertDoublesAreEqual(1.0, floorCircuit.PipeRoute.Vmax, 0.05)
-      Util.AssertDoublesAreEqual(15.47, floorCircuit.PipeRoute.R, 0.05)
-      Util.AssertDoublesAreEqual(60.0, floorCircuit.PipeRoute.Rmax, 0.05)
-      Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Extra_zeta, 0.1)
-      Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Z1, 0.05)
-      Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Extra_kv, 0.05)
-      Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Z2, 0.05)
-      Util.AssertDoublesAreEqual(1.459, floorCircuit.PipeRoute.TubeR, 0.05)
-      Util.AssertDoublesAreEqual(1.33, floorCircuit.PipeRoute.Valve_kv_FO, 0.05)
-      Util.AssertDoublesAreEqual(0.115, floorCircuit.PipeRoute.Z3_FO, 0.001)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(830.1, floorCircuit.Q_HK, 0.1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(142.6, floorCircuit.PipeRoute.G_loop, 0.1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.33, floorCircuit.PipeRoute.V, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(1.0, floorCircuit.PipeRoute.Vmax, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(15.47, floorCircuit.PipeRoute.R, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(60.0, floorCircuit.PipeRoute.Rmax, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Extra_zeta, 0.1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Z1, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Extra_kv, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.0, floorCircuit.PipeRoute.Z2, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(1.459, floorCircuit.PipeRoute.TubeR, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(1.33, floorCircuit.PipeRoute.Valve_kv_FO, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.115, floorCircuit.PipeRoute.Z3_FO, 0.001)
       ' The open-valve loss is TubeR plus Z3_FO: 1.459 + 0.115 = 1.574. The balanced values below
       ' repeat the same sum.
-      Util.AssertDoublesAreEqual(1.574, floorCircuit.PipeRoute.PD_FO, 0.01)
-      Util.AssertDoublesAreEqual(1.34, floorCircuit.PipeRoute.Valve_kv_Balanced, 0.1)
-      Util.AssertDoublesAreEqual(5.0, floorCircuit.PipeRoute.Valve_Turns_Balanced, 0.05)
-      Util.AssertDoublesAreEqual(0.115, floorCircuit.PipeRoute.Z3_BAL, 0.05)
-      Util.AssertDoublesAreEqual(1.574, floorCircuit.PipeRoute.PD_BAL, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(1.574, floorCircuit.PipeRoute.PD_FO, 0.01)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(1.34, floorCircuit.PipeRoute.Valve_kv_Balanced, 0.1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(5.0, floorCircuit.PipeRoute.Valve_Turns_Balanced, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(0.115, floorCircuit.PipeRoute.Z3_BAL, 0.05)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(1.574, floorCircuit.PipeRoute.PD_BAL, 0.05)
    End Sub
 
 
@@ -211,7 +211,7 @@ Public Class Underfloor
       ClickTool("FloorHeating")
       ArchitecturalAbbreviations.Click({1, 1}, {1, 4}, {4, 4}, {4, 1}, {1, 1}, {1, 1.1})
       Dim floorCircuit As UnderfloorCircuit = CType(bld.Elements.Last, UnderfloorCircuit)
-      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply).Single
+      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single).Single
 
       ClickDoublePipeTool()
       ArchitecturalAbbreviations.Click(circuitSupplyPoint, Keys.None)
@@ -230,11 +230,11 @@ Public Class Underfloor
       ArchitecturalAbbreviations.Click({1, 1}, {1, 4}, {4, 4}, {4, 1}, {1, 1}, {1, 1.1})
       Dim serializedAfterFloorHeatingPipe As String = prjh.TakeSnapshot.ToString
       Dim floorCircuit As UnderfloorCircuit = CType(bld.Elements.Last, UnderfloorCircuit)
-      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply).Single
+      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single).Single
 
       Dim mainManifold = HeatingAbbreviations.AddManifold(0, 0)
       ClickDoublePipeTool()
-      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
+      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
       ArchitecturalAbbreviations.Click(supplyPoint, Keys.None)
       ArchitecturalAbbreviations.Click(circuitSupplyPoint, Keys.None)
 
@@ -245,7 +245,7 @@ Public Class Underfloor
       ' This is a character-for-character comparison. Any change to element names, pipe order,
       ' three-decimal coordinates or the G value breaks it.
       Assert.AreEqual(ExpectedSnapShot, serializedAfterLink)
-      ZoomClose()
+      ZoomCloser()
       Dim firstPipe As Heating.Elements.ConnectionPipe = bld.GetElement(Of Heating.Elements.ConnectionPipe)("FP1")
       ClickArrowTool()
       ArchitecturalAbbreviations.Click(firstPipe.Polyline.GetLongestSegment.MidPoint, Keys.None)
@@ -264,12 +264,12 @@ Public Class Underfloor
       ArchitecturalAbbreviations.Click({1, 1}, {1, 4}, {4, 4}, {4, 1}, {1, 1}, {1, 1})
       ArchitecturalAbbreviations.Click({5, 1}, {5, 5}, {10, 5}, {10, 1}, {5, 1}, {5, 1})
       Dim mainManifold = HeatingAbbreviations.AddManifold(0, 0)
-      ClickSinglePipeTool(PipeElevationType.Default, Nothing)
+      ClickSinglePipeTool(PipeElevationType.Manual, Nothing)
       ' The single pipe chains the manifold supply, circuit1's supply point, circuit1's inlet,
       ' circuit2's inlet and the manifold return, in that click order.
       ArchitecturalAbbreviations.Click(mainManifold.GetFirstUnconnectedSecondaryPortsSupplyPoint, Keys.None)
       Dim circuit1 As UnderfloorCircuit = bld.Elements.OfType(Of UnderfloorCircuit)().First
-      ArchitecturalAbbreviations.Click(circuit1.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply).Single, Keys.None)
+      ArchitecturalAbbreviations.Click(circuit1.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single).Single, Keys.None)
       Dim circuit2 As UnderfloorCircuit = bld.Elements.OfType(Of UnderfloorCircuit)().Last
       ArchitecturalAbbreviations.Click(circuit1.GetHotInletPoint, Keys.None)
       ArchitecturalAbbreviations.Click(circuit2.GetHotInletPoint, Keys.None)
@@ -307,11 +307,11 @@ Public Class Underfloor
       ArchitecturalAbbreviations.Click({1, 1}, {1, 4}, {4, 4}, {4, 1}, {1, 1}, {1, 1.1})
       prjh.HydronicTree.Construct(False)
       Dim floorCircuit As UnderfloorCircuit = CType(bld.Elements.Last, UnderfloorCircuit)
-      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply).Single
+      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single).Single
 
       Dim mainManifold = HeatingAbbreviations.AddManifold(0, 0)
       ClickDoublePipeTool()
-      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
+      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
       ArchitecturalAbbreviations.Click(supplyPoint, Keys.None)
       ArchitecturalAbbreviations.Click(circuitSupplyPoint, Keys.None)
 
@@ -344,11 +344,11 @@ Public Class Underfloor
       ArchitecturalAbbreviations.Click({1, 1}, {1, 4}, {4, 4}, {4, 1}, {1, 1}, {1, 1.1})
       prjh.HydronicTree.Construct(False)
       Dim floorCircuit As UnderfloorCircuit = CType(bld.Elements.Last, UnderfloorCircuit)
-      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply).Single
+      Dim circuitSupplyPoint As ConnectionPoint = floorCircuit.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single).Single
 
       Dim mainManifold = HeatingAbbreviations.AddManifold(0, 0)
       ClickDoublePipeTool()
-      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Supply) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
+      Dim supplyPoint As ConnectionPoint = (From p In mainManifold.GetConnectionPoints(ConnectionPoint.Status.Free, ConnectionPoint.Pairing.Single) Where p.ElementType = ConnectionPort.ConnectionTypes.SecondaryPortsSupply).First
       ArchitecturalAbbreviations.Click(supplyPoint, Keys.None)
       ArchitecturalAbbreviations.Click(circuitSupplyPoint, Keys.None)
 
@@ -384,11 +384,11 @@ Public Class Underfloor
       SetPropertyGridValue("PipeRoute.Sigma", 7)
       ' Raising Sigma from 7 to 10 to 15 lowers D_THITA_H from 21.31 to 19.58 to 16.37. The 0.001
       ' tolerance makes these exact regressions.
-      Util.AssertDoublesAreEqual(ufhCircuit.D_THITA_H, 21.3087, 0.001)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(ufhCircuit.D_THITA_H, 21.3087, 0.001)
       SetPropertyGridValue("PipeRoute.Sigma", 10)
-      Util.AssertDoublesAreEqual(ufhCircuit.D_THITA_H, 19.5762, 0.001)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(ufhCircuit.D_THITA_H, 19.5762, 0.001)
       SetPropertyGridValue("PipeRoute.Sigma", 15)
-      Util.AssertDoublesAreEqual(ufhCircuit.D_THITA_H, 16.3704, 0.001)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(ufhCircuit.D_THITA_H, 16.3704, 0.001)
    End Sub
 
    <TestMethod()>
@@ -445,10 +445,10 @@ Public Class Underfloor
       Dim ufhCircuit = CType(SelectedElement, UnderfloorCircuit)
       ' A rectangle circuit has four corner grips, one entry/exit grip and one nodal grip. Any
       ' change in grip layout fails these counts.
-      Assert.AreEqual(4, (From g As aPoint In ufhCircuit.Grips Where g.Type = aPoint.PointType.Corner).Count)
-      Assert.AreEqual(1, (From g As aPoint In ufhCircuit.Grips Where g.Type = aPoint.PointType.EntryExit).Count)
-      Assert.AreEqual(1, (From g As aPoint In ufhCircuit.Grips Where g.Type = aPoint.PointType.Nodal).Count)
-      Dim grip = ufhCircuit.Grips.Single(Function(g) g.Type = aPoint.PointType.Nodal)
+      Assert.AreEqual(4, (From g As aPoint In ufhCircuit.Grips Where g.Type = aPoint.PointType.PolylinePoint).Count)
+      Assert.AreEqual(1, (From g As aPoint In ufhCircuit.Grips Where g.Type = aPoint.PointType.UnderfloorCircuitPipeEntryPoint).Count)
+      Assert.AreEqual(1, (From g As aPoint In ufhCircuit.Grips Where g.Type = aPoint.PointType.Legend).Count)
+      Dim grip = ufhCircuit.Grips.Single(Function(g) g.Type = aPoint.PointType.Legend)
       ClickAndDrag(grip, grip.PolarUp(10), Keys.None)
    End Sub
 
@@ -500,7 +500,7 @@ Public Class Underfloor
       Dim ufhCircuit = CType(bld.Elements.Last, UnderfloorCircuit)
       ' For example, a 0.30 slab gives an expected circuit elevation of 0.25.
       Dim expectedElevation = floorSlab.ConstructionType.Thickness - 0.05
-      Util.AssertDoublesAreEqual(expectedElevation, ufhCircuit.Elevation, 0.001)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(expectedElevation, ufhCircuit.Elevation, 0.001)
    End Sub
 
    <TestMethod>
@@ -568,9 +568,9 @@ Public Class Underfloor
       Assert.AreEqual(heatingRoom, ufhCircuit.RoomUnderneath)
       Assert.AreEqual(otherRoom, underfloorWithRoom.RoomUnderneath)
       Dim q_u_WithoutRoom As Double = ufhCircuit.Q_U
-      Util.AssertDoublesAreEqual(110, q_u_WithoutRoom, 1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(110, q_u_WithoutRoom, 1)
       Dim q_u_WithRoom As Double = underfloorWithRoom.Q_U
-      Util.AssertDoublesAreEqual(159, q_u_WithRoom, 1)
+      VelmeMex.Tests.Util.AssertDoublesAreEqual(159, q_u_WithRoom, 1)
       Assert.IsTrue(q_u_WithRoom > q_u_WithoutRoom)
    End Sub
 

@@ -24,7 +24,7 @@ Public Class UnderfloorDrySlab
     ClickBuildingModelRibbonTab()
     ClickRibbonButton("UFHDryCreateSlab")
     ' The last point repeats the first to close the outline.
-    Click({({0, 0}), ({0, 5}), ({5, 6}), ({6, 0}), ({0, 0})})
+    Click({0, 0}, {0, 5}, {5, 6}, {6, 0}, {0, 0})
     Assert.AreEqual("UFHSlab1", bld.TakeSnapshot().ElementNames)
     ClickRibbonButton("UFHDryAddTiles")
     Click(0.1, 0.1)

@@ -88,7 +88,7 @@ Public Class UnderfloorTemperatures
   End Sub
 
   Private Sub ConnectCircuits(order As PlacementOrder)
-    Dim manifold = bld.Elements.OfType(Of Piping.Elements.Manifold).Single()
+    Dim manifold = bld.Elements.OfType(Of VelmeMex.Piping.Elements.Manifold).Single()
     Dim circuits = bld.Elements.OfType(Of UnderfloorCircuit).ToList()
     If order = PlacementOrder.Reverse Then
       circuits.Reverse()

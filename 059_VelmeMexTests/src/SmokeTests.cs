@@ -48,7 +48,7 @@ namespace VelmeMex.Tests
 		public void TemplatesHaveTheCorrectSchemaVersion()
 		{
 			var schemaVersion = VelmeMex.Applications.Application.Current.ProjectSchemaVersion;
-			var folder = new System.IO.DirectoryInfo(System.IO.Path.Combine(VelmeMex.Applications.Application.Current.ExecutingFolder, "Templates"));
+			var folder = new System.IO.DirectoryInfo(System.IO.Path.Combine(VelmeMex.Applications.Application.Current.ExecutingFolder, "templates"));
 			// Extension match ignores case, so template files whose extension differs only in case
 			// are still checked.
 			var files = folder.GetFiles().Where(f => f.Extension.ToLowerInvariant() == VelmeMex.Applications.Application.Current.FileExtension.ToLowerInvariant()).ToList();

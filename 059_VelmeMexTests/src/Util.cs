@@ -62,8 +62,8 @@ namespace VelmeMex.Tests {
 			Assert.IsFalse( System.Math.Abs(a - b) < threshold );
 		}
 
-		static public void AssertDoublesAreEqual(double a, double b, double threshold = 0.001) {
-			Assert.IsTrue( System.Math.Abs(a - b) < threshold );
+		static public void AssertDoublesAreEqual(double expectedValue, double actualValue, double threshold = 0.001) {
+			Assert.IsTrue( System.Math.Abs(expectedValue - actualValue) < threshold );
 		}
 		static public void AssertDecimalsAreEqual(decimal a, decimal b, decimal threshold = 0.001m) {
 			Assert.IsTrue(System.Math.Abs(a - b) < threshold);

@@ -167,16 +167,20 @@ namespace Infragistics.Win.UltraWinToolbars
             set
             {
                 if (Checked == value) { _checked = value; return; }
-                _checked = value;
-                ToolbarsManager?.SetState(this, value);
+                SetCheckedNoClick(value);
+                // As in the real manager, setting Checked in code fires ToolClick (InitializeChecked does not).
+                ToolbarsManager?.RaiseToolClick(this);
             }
         }
         internal void SetCheckedSilently(bool value) { _checked = value; }
-        public string OptionSetKey { get; set; }
-        public OptionSet OptionSet { get { return OptionSetKey == null ? null : ToolbarsManager?.OptionSets[OptionSetKey]; } }
+        internal void SetCheckedNoClick(bool value) { _checked = value; ToolbarsManager?.SetState(this, value); }
+        string _optionSetKey;
+        /// <summary>Empty, not null, when the button belongs to no option set.</summary>
+        public string OptionSetKey { get { return _optionSetKey ?? ""; } set { _optionSetKey = value; } }
+        public OptionSet OptionSet { get { return OptionSetKey == "" ? null : ToolbarsManager?.OptionSets[OptionSetKey]; } }
         public MenuDisplayStyle MenuDisplayStyle { get; set; }
         public bool ShowCheckmark { get; set; }
-        public bool InitializeChecked(bool value) { _checked = value; return value; }
+        public bool InitializeChecked(bool value) { _checked = value; ToolbarsManager?.StoreState(Key, value); return value; }
     }
 
     /// <summary>A group of state buttons of which one at a time is checked.</summary>
@@ -486,7 +490,7 @@ namespace Infragistics.Win.UltraWinToolbars
             tool.ToolbarsManager = m;
             if (_owner is UltraToolbarsManager && !_tools.Contains(tool)) { tool.Owner = _owner; if (Exists(tool.Key)) throw new ArgumentException("A tool with key " + tool.Key + " already exists."); }
             _tools.Add(tool);
-            if (tool is StateButtonTool sb && sb.OptionSetKey != null && m != null)
+            if (tool is StateButtonTool sb && sb.OptionSetKey != "" && m != null)
             {
                 var os = m.OptionSets[sb.OptionSetKey] ?? m.OptionSets.Add(sb.OptionSetKey);
                 if (!os.Tools.Contains(tool)) os.Tools.Add(tool);
@@ -981,7 +985,7 @@ namespace Infragistics.Win.UltraWinToolbars
             {
                 var os = sb.OptionSet;
                 if (os != null && Checked(sb) && !os.AllowAllUp) { }
-                else sb.Checked = !Checked(sb);
+                else sb.SetCheckedNoClick(!Checked(sb));
             }
             ActiveTool = tool;
             ToolClick?.Invoke(this, new ToolClickEventArgs(tool, null));
@@ -992,12 +996,14 @@ namespace Infragistics.Win.UltraWinToolbars
         internal void SetState(StateButtonTool tool, bool value)
         {
             _states[tool.Key] = value;
-            if (value && tool.OptionSetKey != null)
+            if (value && tool.OptionSetKey != "")
                 foreach (var other in AllTools().OfType<StateButtonTool>().Where(t => t.OptionSetKey == tool.OptionSetKey && t.Key != tool.Key).Select(t => t.Key).Distinct().ToList())
                     _states[other] = false;
             ToolValueChanged?.Invoke(this, new ToolEventArgs(tool));
             Changed();
         }
+        internal void RaiseToolClick(ToolBase tool) { ToolClick?.Invoke(this, new ToolClickEventArgs(tool, null)); }
+        internal void StoreState(string key, bool value) { _states[key] = value; Changed(); }
         internal void RaiseListToolClick(ListTool tool, ListToolItem item) { ToolClick?.Invoke(this, new ToolClickEventArgs(tool, item)); }
         internal void RaiseToolValueChanged(ToolBase tool) { ToolValueChanged?.Invoke(this, new ToolEventArgs(tool)); }
         internal void RaiseBeforeRibbonTabSelected(BeforeRibbonTabSelectedEventArgs e) { BeforeRibbonTabSelected?.Invoke(this, e); }

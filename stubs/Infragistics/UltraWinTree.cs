@@ -662,7 +662,8 @@ namespace Infragistics.Win.UltraWinTree
         }
         internal void CellValueSet(UltraTreeNodeCell cell, object oldValue)
         {
-            if (!Equals(oldValue, cell.Value)) CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(cell, cell.Value));
+            // As in the real tree, CellValueChanged belongs to an edit mode session: a value set in code raises none.
+            if (cell.IsInEditMode && !Equals(oldValue, cell.Value)) CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(cell, cell.Value));
             NodeChanged(cell.Node);
         }
         internal void NodeChecked(UltraTreeNode node)

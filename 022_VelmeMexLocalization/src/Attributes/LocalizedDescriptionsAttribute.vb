@@ -30,7 +30,7 @@ Public Class LocalizedDescriptionsAttribute
 	''' </summary>
 	Public Shared Function CollectAllFromThePropertiesOf(obj As Object, language As String, Optional keyPrefix As String = "") As Dictionary(Of String, String)
 		Dim res As New Dictionary(Of String, String)
-		For Each pInfo As PropertyInfo In obj.GetProperties
+		For Each pInfo As PropertyInfo In obj.GetType.GetProperties
 			If pInfo.GetAttribute(Of LocalizedNameAttribute)() IsNot Nothing OrElse
 			   pInfo.GetAttribute(Of LocalizedNamesAttribute)() IsNot Nothing Then Continue For
 			Dim descriptions = pInfo.GetAttribute(Of LocalizedDescriptionsAttribute)()

@@ -43,7 +43,7 @@ Public Class LocalizedNamesAttribute
 	''' </summary>
 	Public Shared Function CollectAllFromThePropertiesOf(obj As Object, language As String, Optional keyPrefix As String = "") As Dictionary(Of String, String)
 		Dim res As New Dictionary(Of String, String)
-		For Each pInfo As PropertyInfo In obj.GetProperties
+		For Each pInfo As PropertyInfo In obj.GetType.GetProperties
 			Dim namesAttr = pInfo.GetAttribute(Of LocalizedNamesAttribute)()
 			If namesAttr Is Nothing Then Continue For
 			Dim t As LocalizedNameAttribute = namesAttr.Names.FirstOrDefault(Function(n) n.Language.Is(language))

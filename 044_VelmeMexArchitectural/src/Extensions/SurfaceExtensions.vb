@@ -10,6 +10,7 @@ Namespace Extensions
         ''' <summary>
         ''' Prepares the surfaces in a text table
         ''' </summary>
+        <System.Runtime.CompilerServices.Extension>
         Public Function Tabulate(surfaces As IEnumerable(Of Surface), Optional propertyNames As String() = Nothing, Optional applyOrderingByLabel As Boolean = True) As String
             ' Materialize the sequence once so it is enumerated a single time; a Nothing sequence
             ' throws ArgumentNullException here.

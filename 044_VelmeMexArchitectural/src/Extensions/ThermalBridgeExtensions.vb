@@ -11,6 +11,7 @@ Namespace Extensions
         ''' Bridges are always sorted by name; OrderBy is stable, so bridges with equal names keep
         ''' their input order.
         ''' </summary>
+        <System.Runtime.CompilerServices.Extension>
         Public Function Tabulate(bridges As IEnumerable(Of ThermalBridge)) As String
             ' Sort
             Dim ordered = bridges.OrderBy(Function(s) s.Name)

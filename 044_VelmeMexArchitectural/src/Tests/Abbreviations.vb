@@ -54,6 +54,17 @@ Public Module Abbreviations
         Closed
     End Enum
 
+    ''' <summary>
+    ''' What the thermal bridge tool takes before its clicks.
+    ''' </summary>
+    Public Enum ThermalBridgeTypeToSelect
+        ''' <summary>The code, name and psi the tool's ribbon holds already.</summary>
+        None
+        ''' <summary>A bridge of the thermal bridges library, picked with the "SelectBridgeType" button, so it
+        ''' comes with its code, name and psi.</summary>
+        WithName
+    End Enum
+
 #End Region
 
 #Region "Project, building, panel"
@@ -165,6 +176,14 @@ Public Module Abbreviations
         bld.ActiveFloor = floor
     End Sub
 
+    ''' <summary>
+    ''' Removes the active floor, with its elements, through the ribbon's RemoveFloor button.
+    ''' </summary>
+    Public Sub RemoveFloor()
+        ClickBuildingModelRibbonTab()
+        VelmeMex.Tests.Abbreviations.ClickRibbonButton("RemoveFloor")
+    End Sub
+
 #End Region
 
 #Region "Tools"
@@ -259,9 +278,68 @@ Public Module Abbreviations
         End If
     End Sub
 
-    Public Sub ClickContextMenuItem(captionLike As String())
+    ''' <summary>
+    ''' Clicks the context menu item whose caption is like one of the captions given (e.g. the
+    ''' English and the Greek one).
+    ''' </summary>
+    Public Sub ClickContextMenuItem(ParamArray captionLike As String())
         pnl.ClickContextMenuItem(captionLike)
     End Sub
+
+    ''' <summary>
+    ''' Starts the slab tool with a slab construction type of a floor on the ground, the one 30 cm
+    ''' thick when the building has it, and sets the tool to draw floors.
+    ''' </summary>
+    Public Sub ClickSlabTool_Ground30cm()
+        Dim groundTypes = bld.ConstructionTypes.Where(
+            Function(c) c.ElementType = ConstructionType.ElementTypes.Slabs AndAlso
+                        c.UmaxCategory = ConstructionType.UMaxRestrictionsCategory.FloorOnGround_UFB_max).ToList
+        Dim ground = If(groundTypes.FirstOrDefault(Function(c) Math.Abs(c.Thickness - 0.3) < 0.001), groundTypes.FirstOrDefault)
+        ClickSlabTool(ground)
+        VelmeMex.Tests.Abbreviations.ClickRibbonButton("SlabFloor")
+    End Sub
+
+    ''' <summary>
+    ''' Starts the thermal bridge tool. With WithName, the bridge is taken from the thermal bridges
+    ''' library through the tool's "SelectBridgeType" button.
+    ''' </summary>
+    Public Sub ClickThermalBridgeTool(Optional typeToSelect As ThermalBridgeTypeToSelect = ThermalBridgeTypeToSelect.None)
+        ClickTool("ThermalBridge")
+        If typeToSelect = ThermalBridgeTypeToSelect.WithName Then
+            VelmeMex.Tests.Abbreviations.ClickRibbonButton("SelectBridgeType")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Draws a room with the room tool by its outline: one click on each point and a last click on
+    ''' the first one, which closes it. Automatic room detection is switched off for the clicks, so
+    ''' the room follows the points and not the walls around them. Returns the new room, renamed
+    ''' when a name is given.
+    ''' </summary>
+    Public Function AddRoom(points As IEnumerable(Of Point), Optional name As String = Nothing) As Room
+        Dim tool = ClickRoomTool()
+        Dim autoDetect = tool IsNot Nothing AndAlso tool.AutoDetectRooms
+        If autoDetect Then VelmeMex.Tests.Abbreviations.ClickRibbonButton("AutoDetectRooms")
+        Dim outline = points.ToList
+        For Each p In outline
+            Click(p, Keys.None)
+        Next
+        Click(outline.First, Keys.None)
+        If autoDetect Then VelmeMex.Tests.Abbreviations.ClickRibbonButton("AutoDetectRooms")
+        Dim newRoom = bld.Rooms.Last
+        If Not String.IsNullOrEmpty(name) Then newRoom.Name = name
+        Return newRoom
+    End Function
+
+    ''' <summary>
+    ''' Draws a width by height room (5 by 5 unless told) from the corner, counter-clockwise.
+    ''' </summary>
+    Public Function AddRoom(corner As Point, Optional width As Double = 5, Optional height As Double = 5, Optional name As String = Nothing) As Room
+        Return AddRoom({New Point(corner.X, corner.Y, corner.Z, -1, -1),
+                        New Point(corner.X + width, corner.Y, corner.Z, -1, -1),
+                        New Point(corner.X + width, corner.Y + height, corner.Z, -1, -1),
+                        New Point(corner.X, corner.Y + height, corner.Z, -1, -1)}, name)
+    End Function
 
     ''' <summary>
     ''' Adds a column at (x, y) with the column tool and returns it.
@@ -382,6 +460,15 @@ Public Module Abbreviations
         pnl.Editor2dSetViewSize(pnl.Editor2d.Document.ActiveLayOut.ViewSize / 4)
     End Sub
 
+    ''' <summary>
+    ''' The view size a new floor opens with (10 m), so snapping distances are the usual ones
+    ''' whatever zoom a test set before.
+    ''' </summary>
+    Public Sub ZoomTypical()
+        Const TypicalViewSize As Double = 10
+        pnl.Editor2dSetViewSize(TypicalViewSize)
+    End Sub
+
 #End Region
 
 #Region "Property grid"
@@ -405,6 +492,35 @@ Public Module Abbreviations
 #End Region
 
 #Region "Asserts"
+
+    ''' <summary>
+    ''' Fails unless the building's element names, in the order of its snapshot, are the ones
+    ''' given ("MNF1, RAD1, P1").
+    ''' </summary>
+    Public Sub AssertElementNames(expectedNames As String)
+        Assert.AreEqual(expectedNames, bld.TakeSnapshot.ElementNames)
+    End Sub
+
+    ''' <summary>
+    ''' Fails unless the building holds exactly count elements of type T.
+    ''' </summary>
+    Public Sub AssertTypedElementsCount(Of T)(count As Integer)
+        Assert.AreEqual(count, bld.Elements.OfType(Of T).Count)
+    End Sub
+
+    ''' <summary>
+    ''' Fails unless the active tool, with the cursor at the point, draws the snap-to-point marker.
+    ''' </summary>
+    Public Sub AssertThatActionDrawFiguresContainSnapToPointFigures(point As Point)
+        Assert.IsTrue(TestActionDraw(point).Figures.Any(Function(f) f.Label = "SnapToPoint"))
+    End Sub
+
+    ''' <summary>
+    ''' Fails if the active tool, with the cursor at the point, draws the snap-to-point marker.
+    ''' </summary>
+    Public Sub AssertThatActionDrawFiguresDoNotContainSnapToPointFigures(point As Point)
+        Assert.IsFalse(TestActionDraw(point).Figures.Any(Function(f) f.Label = "SnapToPoint"))
+    End Sub
 
     Public Sub AssertDoublesAreEqual(expected As Double, actual As Double, delta As Double)
         Util.AssertDoublesAreEqual(expected, actual, delta)

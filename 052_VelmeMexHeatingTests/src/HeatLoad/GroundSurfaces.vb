@@ -197,7 +197,7 @@ End Class
   End Sub
 
   <TestMethod()> Sub GroundSurfaceBValues()
-    Dim floorConstructionType = New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.calculated}
+    Dim floorConstructionType = New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.FromAnalysis}
     Dim floor = New Surface With {.ElementType = floorConstructionType}
     With floor
       ' 10 × 10 floor: B' = A / (0.5 × P) = 100 / (0.5 × 40) = 5.
@@ -214,7 +214,7 @@ End Class
   End Sub
 
   <TestMethod()> Sub GroundSurfaceConstrainedBValues_OutsideBoundaries_2_and_50()
-    Dim floorConstructionType = New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.calculated}
+    Dim floorConstructionType = New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.FromAnalysis}
     Dim floor = New Surface With {.ElementType = floorConstructionType}
     With floor
       ' 1000 × 1000 floor: 1,000,000 / (0.5 × 4000) = 500. This is above the upper limit, so the

@@ -31,11 +31,11 @@ Namespace HeatLoad
     ''' equals bvalue. For example, 10 gives a 20 × 20 slab, A = 400, P = 80, B' = 10.
     ''' </summary>
     Private Function GetTestSurface(ByVal bvalue As Double, ByVal uValue As Double, ByVal elevation As Double) As Surface
-        Dim [ctype] As New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.U, .U = uValue}
+        Dim [ctype] As New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.UserDefined, .U = uValue}
         Dim s As New Surface With {.ElementType = [ctype]}
         With s
             .ContactType = SurfaceContactType.ToGround
-            .HeatingType = SurfaceHeatingType.Floor
+            .HeatingType = SurfaceHeatingType.ToGround
             .OuterPolyline = (New Geometry.Rectangle(2 * bvalue, 2 * bvalue, Geometry.Point.Zero, 0).ToPolyline).WithZ(elevation)
             ' Must follow OuterPolyline, because the exposed perimeter is taken from the outline.
             .ExposedPerimeter = .GetExposedPerimeter

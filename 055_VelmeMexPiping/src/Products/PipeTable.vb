@@ -20,9 +20,11 @@ Namespace Products
             Flexible = 1
             Drainage = 2
             FlexibleAirDuct = 3
-            FlexiblePipe = 4
-            RigidPipe = 5
-            FlexibleDuct = 6
+            ' The project's pipe collections (HeatingProject.PipesCollection, GetPipeTables) name
+            ' the same three kinds with these names.
+            FlexiblePipe = Flexible
+            RigidPipe = Rigid
+            FlexibleDuct = FlexibleAirDuct
             RainWater = 7
             PVC = 8
             PP_R = 9

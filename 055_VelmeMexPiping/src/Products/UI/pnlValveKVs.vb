@@ -559,7 +559,7 @@ Public Class pnlValveKVs
 
     Private Sub ComboGUnit_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboGUnit.SelectedIndexChanged, ComboPDUnit.SelectedIndexChanged
 
-        If Me.lChangeByCode Then Exit Sub
+        If Me.lChangeByCode OrElse Me._valveKVs Is Nothing Then Exit Sub
         Dim UnitOld As Integer
 
         If sender Is Me.ComboGUnit Then

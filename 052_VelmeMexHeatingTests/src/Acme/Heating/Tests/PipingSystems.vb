@@ -1,15 +1,15 @@
 Imports VelmeMex.Heating.Tests
 Imports Microsoft.VisualStudio.TestTools.UnitTesting
 Imports System.Windows.Forms
-Imports Acme.Architectural.Tests
-Imports Acme.Tests
-Imports Acme.TSystem.ComponentModel
+Imports VelmeMex.Architectural.Tests
+Imports VelmeMex.Tests
+Imports VelmeMex.TSystem.ComponentModel
 Imports Infragistics.Win.UltraWinToolbars
-Imports Acme.Piping
-Imports Acme.Piping.Elements
-Imports Acme.Piping.Products
+Imports VelmeMex.Piping
+Imports VelmeMex.Piping.Elements
+Imports VelmeMex.Piping.Products
 
-Namespace Global.Acme.Heating.Tests
+Namespace Global.VelmeMex.Heating.Tests
 <TestClass()>
 Public Class PipingSystems
      <ClassInitialize()>
@@ -26,8 +26,8 @@ Public Class PipingSystems
 
         ' Only a free port of the manifold's end connection type is used; First throws if the
         ' manifold has none.
-        Dim manifoldPoint = mnf.GetConnectionPoints(ConnectionPoint.Status.All, ConnectionPoint.Pairing.NotPaired).First(Function(pt) pt.ElementType = ConnectionPort.ConnectionTypes.CTEnd)
-        Dim radiatorPoint = rad.GetConnectionPoints(ConnectionPoint.Status.All, ConnectionPoint.Pairing.NotPaired).First
+        Dim manifoldPoint = mnf.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Single).First(Function(pt) pt.ElementType = ConnectionPort.ConnectionTypes.CTEnd)
+        Dim radiatorPoint = rad.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Single).First
 
         Call ClickDoublePipeTool()
         ' The non-rigid piping system gives the flexible twin pipes; First throws if the settings
@@ -38,7 +38,7 @@ Public Class PipingSystems
         Call Click(manifoldPoint, Keys.None)
         ' A bend point two units above the manifold port sets the route the expected coordinates
         ' rely on.
-        Call Click(CType(manifoldPoint, Acme.Geometry.Point).PolarUp(2), Keys.None)
+        Call Click(CType(manifoldPoint, VelmeMex.Geometry.Point).PolarUp(2), Keys.None)
         Call Click(radiatorPoint, Keys.None)
 
         Dim actualSnapshot = prjh.TakeSnapshot().ToString()
