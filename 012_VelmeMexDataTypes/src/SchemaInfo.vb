@@ -63,7 +63,7 @@ Public Class SchemaInfo
         [Voltage] = NumericUpDown
         [ThermalResistance] = NumericUpDown
         [Dimension] = NumericUpDown
-        [PhysicalProperty] = NumericUpDown
+        [PhysicalProperty] = Text
         ''' <summary>
         ''' An ordinary or computed value, shown and edited as text.
         ''' </summary>
@@ -184,7 +184,7 @@ Public Class SchemaInfo
     ''' Returns the cached instance when an equal one exists, otherwise caches and returns the
     ''' new one. The result is shared by every wrapper built with the same settings.
     ''' </summary>
-    Public Shared Function GetSchemaInfo(Optional defaultValue As Object = Nothing,
+    Public Shared Function GetSchemaInfo(Optional defaultValue As Object = 0,
         Optional symbol As String = "",
         Optional Format As String = "",
         Optional Min As Decimal = Decimal.MinValue,

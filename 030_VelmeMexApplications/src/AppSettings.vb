@@ -9,7 +9,7 @@ Public Class AppSettings
     Implements ISerializable
 
     Protected _guid As Guid = Guid.NewGuid
-    Protected _Language As New TString("Greek")
+    Protected _Language As New TString(Application.GetBuildLanguage)
     Protected _LastCheckForUpdates As New TDate(Date.Now)
     Protected _LastVersion As New TString("14.0.0.0")
     Protected _LastOpenFolder As New TString("")

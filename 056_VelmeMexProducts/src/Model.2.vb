@@ -238,23 +238,23 @@ Public Enum Categories
     <Attributes.Domain(Domain.Common)> PipeAccessories = 10001
 
     ''' <summary>Other names the piping code uses for the categories above.</summary>
-    RigidPipe = RigidPipes
-    PipeRigid = RigidPipes
-    PipeTables = RigidPipes
-    FlexiblePipe = FlexiblePipes
-    PipeFlexible = FlexiblePipes
-    PipeFlexTables = FlexiblePipes
-    DrainagePipe = DrainagePipes
-    PipeDrainage = DrainagePipes
-    PipeDrainageTables = DrainagePipes
-    FlexibleDuct = FlexibleDucts
-    PipeHose = FlexibleDucts
-    Accessories = PipeAccessories
-    AccessoriesProductsCategory = PipeAccessories
-    PipeAccessory = PipeAccessories
-    Pumps = CirculatorPumps
-    PipeAcessories = PipeAccessories
-    PipingSystemAccessories = PipeAccessories
+    <Attributes.Domain(Domain.Piping)> RigidPipe = RigidPipes
+    <Attributes.Domain(Domain.Piping)> PipeRigid = RigidPipes
+    <Attributes.Domain(Domain.Piping)> PipeTables = RigidPipes
+    <Attributes.Domain(Domain.Piping)> FlexiblePipe = FlexiblePipes
+    <Attributes.Domain(Domain.Piping)> PipeFlexible = FlexiblePipes
+    <Attributes.Domain(Domain.Piping)> PipeFlexTables = FlexiblePipes
+    <Attributes.Domain(Domain.Piping)> DrainagePipe = DrainagePipes
+    <Attributes.Domain(Domain.Piping)> PipeDrainage = DrainagePipes
+    <Attributes.Domain(Domain.Piping)> PipeDrainageTables = DrainagePipes
+    <Attributes.Domain(Domain.Piping)> FlexibleDuct = FlexibleDucts
+    <Attributes.Domain(Domain.Piping)> PipeHose = FlexibleDucts
+    <Attributes.Domain(Domain.Common)> Accessories = PipeAccessories
+    <Attributes.Domain(Domain.Common)> AccessoriesProductsCategory = PipeAccessories
+    <Attributes.Domain(Domain.Common)> PipeAccessory = PipeAccessories
+    <Attributes.Domain(Domain.Heating)> Pumps = CirculatorPumps
+    <Attributes.Domain(Domain.Common)> PipeAcessories = PipeAccessories
+    <Attributes.Domain(Domain.Common)> PipingSystemAccessories = PipeAccessories
 
     ''' <summary>
     ''' Heating categories the heating program names on their own: the manifold kinds, the pipe
@@ -280,69 +280,69 @@ Public Enum Categories
     ''' <summary>Other names the heating code uses for the categories above.</summary>
     ''' The heating manager's list of categories (ProductCategories) names the catalogue
     ''' categories whose tables the project keeps (GetProductTables) by these names.
-    Collector = BoilerRoomManifolds
-    Shunt_Manifold = CustomMadeManifolds
-    PVC_Pipe = RigidPipes
-    PERT_Pipe = FlexiblePipes
-    measurement_grp_Polyethylene_pipe = FlexibleDucts
-    diffuser_model_wfp_filter = RectangularDucts
-    well_pump = CirculatorPumps
-    Radiator = Radiators
-    Panel = Radiators
-    Boiler = HeatingBoilers
-    HeatBoiler = HeatingBoilers
-    BoilerStandar = HeatingBoilers
-    Burner = Burners
-    Expansion_tank = ExpansionTanks
-    ExpTank = ExpansionTanks
-    heat_pump_pool = HeatPumps
-    HeatPump = HeatPumps
-    HeatPump_Mono = HeatPumps
-    FCU = FCUs
-    FCUnit = FCUs
-    DHWBoiler = DHWBoilers
-    DHW_Boiler = DHWBoilers
-    BoilerDHW = DHWBoilers
-    Gas_Boiler = GasBoilers
-    GasBoiler = GasBoilers
-    BoilerCond = GasBoilers
-    BufferTank = BufferTanks
-    DX_Air_Conditioner_Split_System = DXAirConditionerSplitSystems
-    DXSplitSystem = DXAirConditionerSplitSystems
-    DXAirConditionerSplitSystem = DXAirConditionerSplitSystems
-    AirCond_DirectExpansion_Split = DXAirConditionerSplitSystems
-    DX_Air_Conditioner_Out_Door_Units = DXAirConditionerOutdoors
-    DXSplitSystemOut = DXAirConditionerOutdoors
-    DXAirConditionerOutDoorUnit = DXAirConditionerOutdoors
-    AirCond_DirectExpansion_OutDoorUnit = DXAirConditionerOutdoors
-    DX_Air_Conditioner_In_Door_Units = DXAirConditionerIndoors
-    DXSplitSystemIn = DXAirConditionerIndoors
-    DXAirConditionerInDoorUnit = DXAirConditionerIndoors
-    AirCond_DirectExpansion_InDoorUnit = DXAirConditionerIndoors
-    AirDiffuser = AirDiffusers
-    Cat_AirDiffusers = AirDiffusers
-    HRV = HeatRecoveryVentilators
-    HeatRecVentil = HeatRecoveryVentilators
-    UFHPlate = UFHPlates
-    UnderfloorHeatingPlate = UFHPlates
-    Manifold = ApartmentManifolds
-    Manifold_Standar = ApartmentManifolds
-    BoilerManifold = BoilerRoomManifolds
-    BoilerRoomManifold = BoilerRoomManifolds
-    CustomMadeManifold = CustomMadeManifolds
-    Pump = CirculatorPumps
-    CirculatorPump = CirculatorPumps
-    heating_cooling_pump = CirculatorPumps
-    RectDuct = RectangularDucts
+    <Attributes.Domain(Domain.Common)> Collector = BoilerRoomManifolds
+    <Attributes.Domain(Domain.Heating)> Shunt_Manifold = CustomMadeManifolds
+    <Attributes.Domain(Domain.Piping)> PVC_Pipe = RigidPipes
+    <Attributes.Domain(Domain.Piping)> PERT_Pipe = FlexiblePipes
+    <Attributes.Domain(Domain.Piping)> measurement_grp_Polyethylene_pipe = FlexibleDucts
+    <Attributes.Domain(Domain.Piping)> diffuser_model_wfp_filter = RectangularDucts
+    <Attributes.Domain(Domain.Heating)> well_pump = CirculatorPumps
+    <Attributes.Domain(Domain.Heating)> Radiator = Radiators
+    <Attributes.Domain(Domain.Heating)> Panel = Radiators
+    <Attributes.Domain(Domain.Heating)> Boiler = HeatingBoilers
+    <Attributes.Domain(Domain.Heating)> HeatBoiler = HeatingBoilers
+    <Attributes.Domain(Domain.Heating)> BoilerStandar = HeatingBoilers
+    <Attributes.Domain(Domain.Heating)> Burner = Burners
+    <Attributes.Domain(Domain.Heating)> Expansion_tank = ExpansionTanks
+    <Attributes.Domain(Domain.Heating)> ExpTank = ExpansionTanks
+    <Attributes.Domain(Domain.Heating)> heat_pump_pool = HeatPumps
+    <Attributes.Domain(Domain.Heating)> HeatPump = HeatPumps
+    <Attributes.Domain(Domain.Heating)> HeatPump_Mono = HeatPumps
+    <Attributes.Domain(Domain.Heating)> FCU = FCUs
+    <Attributes.Domain(Domain.Heating)> FCUnit = FCUs
+    <Attributes.Domain(Domain.Heating)> DHWBoiler = DHWBoilers
+    <Attributes.Domain(Domain.Heating)> DHW_Boiler = DHWBoilers
+    <Attributes.Domain(Domain.Heating)> BoilerDHW = DHWBoilers
+    <Attributes.Domain(Domain.Common)> Gas_Boiler = GasBoilers
+    <Attributes.Domain(Domain.Common)> GasBoiler = GasBoilers
+    <Attributes.Domain(Domain.Common)> BoilerCond = GasBoilers
+    <Attributes.Domain(Domain.Heating)> BufferTank = BufferTanks
+    <Attributes.Domain(Domain.AirConditioning)> DX_Air_Conditioner_Split_System = DXAirConditionerSplitSystems
+    <Attributes.Domain(Domain.AirConditioning)> DXSplitSystem = DXAirConditionerSplitSystems
+    <Attributes.Domain(Domain.AirConditioning)> DXAirConditionerSplitSystem = DXAirConditionerSplitSystems
+    <Attributes.Domain(Domain.AirConditioning)> AirCond_DirectExpansion_Split = DXAirConditionerSplitSystems
+    <Attributes.Domain(Domain.AirConditioning)> DX_Air_Conditioner_Out_Door_Units = DXAirConditionerOutdoors
+    <Attributes.Domain(Domain.AirConditioning)> DXSplitSystemOut = DXAirConditionerOutdoors
+    <Attributes.Domain(Domain.AirConditioning)> DXAirConditionerOutDoorUnit = DXAirConditionerOutdoors
+    <Attributes.Domain(Domain.AirConditioning)> AirCond_DirectExpansion_OutDoorUnit = DXAirConditionerOutdoors
+    <Attributes.Domain(Domain.AirConditioning)> DX_Air_Conditioner_In_Door_Units = DXAirConditionerIndoors
+    <Attributes.Domain(Domain.AirConditioning)> DXSplitSystemIn = DXAirConditionerIndoors
+    <Attributes.Domain(Domain.AirConditioning)> DXAirConditionerInDoorUnit = DXAirConditionerIndoors
+    <Attributes.Domain(Domain.AirConditioning)> AirCond_DirectExpansion_InDoorUnit = DXAirConditionerIndoors
+    <Attributes.Domain(Domain.AirConditioning)> AirDiffuser = AirDiffusers
+    <Attributes.Domain(Domain.AirConditioning)> Cat_AirDiffusers = AirDiffusers
+    <Attributes.Domain(Domain.AirConditioning)> HRV = HeatRecoveryVentilators
+    <Attributes.Domain(Domain.AirConditioning)> HeatRecVentil = HeatRecoveryVentilators
+    <Attributes.Domain(Domain.Heating)> UFHPlate = UFHPlates
+    <Attributes.Domain(Domain.Heating)> UnderfloorHeatingPlate = UFHPlates
+    <Attributes.Domain(Domain.Heating)> Manifold = ApartmentManifolds
+    <Attributes.Domain(Domain.Heating)> Manifold_Standar = ApartmentManifolds
+    <Attributes.Domain(Domain.Common)> BoilerManifold = BoilerRoomManifolds
+    <Attributes.Domain(Domain.Common)> BoilerRoomManifold = BoilerRoomManifolds
+    <Attributes.Domain(Domain.Heating)> CustomMadeManifold = CustomMadeManifolds
+    <Attributes.Domain(Domain.Heating)> Pump = CirculatorPumps
+    <Attributes.Domain(Domain.Heating)> CirculatorPump = CirculatorPumps
+    <Attributes.Domain(Domain.Heating)> heating_cooling_pump = CirculatorPumps
+    <Attributes.Domain(Domain.Piping)> RectDuct = RectangularDucts
     ''' <summary>The tubes of underfloor heating.</summary>
-    Tubes = PERT_Pipe
-    HeatingPipes = PERT_Pipe
+    <Attributes.Domain(Domain.Piping)> Tubes = PERT_Pipe
+    <Attributes.Domain(Domain.Piping)> HeatingPipes = PERT_Pipe
 
     ''' <summary>
     ''' A product that belongs to no catalogue category. It has no library of its own, so no
     ''' default table is set up for it. Zero, so it is also what an unset Categories holds.
     ''' </summary>
-    Other = 0
+    <Attributes.Domain(Domain.Common)> Other = 0
 End Enum
 
 Namespace Pricing

@@ -57,7 +57,7 @@ Partial Public Class PropertiesGrid
 		Undefined = 20
 	    ''' <summary>Other names the piping tools use for the editors above.</summary>
 	    Numeric = NumericUpDown
-	    Offset = NumericUpDown
+	    Offset = SubObject
 	    ComboWithText = Combobox
 	    ComboBoxEdit = Combobox
 	    ExtendedList = ObjectList

@@ -155,9 +155,11 @@ Partial Public Class PropertiesGrid
     End Property
 
     ''' <summary>
-    ''' Replaces the properties shown. Hidden categories are cleared with them.
+    ''' Replaces the properties shown. Hidden categories are cleared with them, and so is the
+    ''' source: the new properties are shown once the caller sets the object they describe.
     ''' </summary>
     Public Sub InitializeProperties(items As IEnumerable(Of PropData))
+        _Source = Nothing
         _Items = New PropDataCollection
         _HiddenCategories.Clear()
         _ListObjectIndexes.Clear()

@@ -144,6 +144,15 @@ Public Class Wall
         End Get
     End Property
 
+    ''' <summary>
+    ''' A click on a wall picks it before a room or a slab under it, an opening before it.
+    ''' </summary>
+    Public Overrides ReadOnly Property SelectionPriority As Integer
+        Get
+            Return 30
+        End Get
+    End Property
+
     Public Property FromPoint As Point
         Get
             Return _FromPoint
@@ -183,7 +192,8 @@ Public Class Wall
     End Property
 
     ''' <summary>
-    ''' The absolute height of the bottom of the wall.
+    ''' The height of the bottom of the wall above its floor (openings and the wall updater add the
+    ''' floor's elevation to it).
     ''' </summary>
     <PropertyCategory(PropertyCategory.General)>
     <LocalizedNames("Elevation", "Υψόμετρο")>
@@ -198,13 +208,13 @@ Public Class Wall
 
     Public ReadOnly Property AbsoluteBottom As Double
         Get
-            Return Elevation
+            Return If(Floor Is Nothing, 0, Floor.Elevation) + Elevation
         End Get
     End Property
 
     Public ReadOnly Property AbsoluteTop As Double
         Get
-            Return Elevation + Height
+            Return AbsoluteBottom + Height
         End Get
     End Property
 
@@ -624,6 +634,28 @@ Public Class Wall
     End Property
 
     ''' <summary>
+    ''' The lengths in plan of the left face, the right face and the axis, as the property grid
+    ''' shows them.
+    ''' </summary>
+    Public ReadOnly Property LeftLength As Double
+        Get
+            Return LeftLine.Length2D
+        End Get
+    End Property
+
+    Public ReadOnly Property RightLength As Double
+        Get
+            Return RightLine.Length2D
+        End Get
+    End Property
+
+    Public ReadOnly Property MiddleLength As Double
+        Get
+            Return Length
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The gross area of the exterior face (length of the left face times height), openings
     ''' included.
     ''' </summary>
@@ -805,9 +837,9 @@ Public Class Wall
 
     Private Sub UpdateGrips()
         _Grips = New List(Of aPoint)
-        Dim pFrom As New aPoint(FromPoint) With {.Type = aPoint.PointType.WallFromPoint}
+        Dim pFrom As New aPoint(FromPoint, Me, aPoint.PointType.WallFromPoint)
         pFrom.Elements.Add(Me)
-        Dim pTo As New aPoint(ToPoint) With {.Type = aPoint.PointType.WallToPoint}
+        Dim pTo As New aPoint(ToPoint, Me, aPoint.PointType.WallToPoint)
         pTo.Elements.Add(Me)
         _Grips.Add(pFrom)
         _Grips.Add(pTo)

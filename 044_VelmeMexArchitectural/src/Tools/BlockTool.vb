@@ -129,7 +129,7 @@ Public Class BlockTool
       Get
          If UnitTestsUtil.InUnitTests Then
             Dim folder = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
-            Return Path.Combine(folder, "tests\userlibraries\archblocks")
+            Return Path.Combine(folder, "tests", "userlibraries", "archblocks")
          Else
             Return VelmeMex.Applications.Application.Current.Folders.UserLibrariesFolder("archblocks")
          End If

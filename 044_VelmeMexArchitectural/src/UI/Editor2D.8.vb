@@ -92,15 +92,15 @@ Partial Public NotInheritable Class Editor2D
         ' Walls may already appear several times in Walls. The Contains checks below keep each one
         ' once and leave deleted walls out.
         Dim allelements As New List(Of Elements.Element)
-        allelements.AddRange(a.ElementsAdded)
+        allelements.AddRange(a.SketchesToAdd)
         allelements.AddRange(a.ElementsModified)
         For Each w In Walls   'we update those too... apparently this must happen before resketching
             w.UpdateGeometry()
-            If Not allelements.Contains(w) AndAlso Not a.ElementsDeleted.Contains(w) Then allelements.Add(w)
+            If Not allelements.Contains(w) AndAlso Not a.SketchesToDelete.Contains(w) Then allelements.Add(w)
         Next
         For Each w In ExtraWalls
             w.UpdateGeometry()
-            If Not allelements.Contains(w) AndAlso Not a.ElementsDeleted.Contains(w) Then allelements.Add(w)
+            If Not allelements.Contains(w) AndAlso Not a.SketchesToDelete.Contains(w) Then allelements.Add(w)
         Next
         allelements.RemoveAll(Function(el) TypeOf el Is Room Or TypeOf el Is Footing)  ' pyrofaistes and rooms effect wall creation during resketching. They are not included in elementsToResketch
 
@@ -145,10 +145,10 @@ Partial Public NotInheritable Class Editor2D
             If esf Is Nothing Then Continue For
             Dim adel = Function(el As IEnumerable(Of Elements.Element)) el.ToList
 
-            Dim AddedList As List(Of Element) = adel(added)
+            Dim AddedList As List(Of Element) = adel(added.Where(Function(e) e.Floor Is Nothing OrElse e.Floor Is esf.Floor OrElse e.IsVisibleInFloor(esf.Floor)))
             Dim DeletedList As List(Of Element) = adel(deleted)
             DeletedList.AddRange(esf.Sketches.Select(Function(sk) sk.Element).Where(Function(e) Not e.IsVisibleInFloor(ActiveFloorSketch.Floor)))
-            Dim ModifiedList As List(Of Element) = adel(modified)
+            Dim ModifiedList As List(Of Element) = adel(modified.Where(Function(e) e.Floor Is Nothing OrElse e.Floor Is esf.Floor OrElse e.IsVisibleInFloor(esf.Floor)))
             esf.Resketch(AddedList, DeletedList, ModifiedList, lRedrawGrips, RedrawVD)
         Next
     End Sub

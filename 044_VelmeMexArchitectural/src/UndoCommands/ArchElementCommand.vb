@@ -81,20 +81,22 @@ Namespace UndoCommands
         Public Property NoResketch As Boolean
 
         ''' <summary>
-        ''' The elements whose sketches are added: those the command adds.
+        ''' The elements whose sketches are added: those the command adds, or after an undo those
+        ''' it had deleted.
         ''' </summary>
         Public ReadOnly Property SketchesToAdd As List(Of Element)
             Get
-                Return ElementsAdded
+                Return If(Executed, ElementsAdded, ElementsDeleted)
             End Get
         End Property
 
         ''' <summary>
-        ''' The elements whose sketches are deleted: those the command deletes.
+        ''' The elements whose sketches are deleted: those the command deletes, or after an undo
+        ''' those it had added.
         ''' </summary>
         Public ReadOnly Property SketchesToDelete As List(Of Element)
             Get
-                Return ElementsDeleted
+                Return If(Executed, ElementsDeleted, ElementsAdded)
             End Get
         End Property
 

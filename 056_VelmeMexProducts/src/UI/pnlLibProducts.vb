@@ -74,9 +74,9 @@ Partial Public Class pnlLibProducts
 
     Private _MouseDownNode As System.Windows.Forms.TreeNode
 
-    Private _tablesToShow As List(Of ModelTable)
-    Private _manufacturersToShow As List(Of VelmeMex.Libraries.Manufacturer)
-    Private _categoriesToShow As List(Of VelmeMex.Models.Category)
+    Private _tablesToShow As New List(Of ModelTable)
+    Private _manufacturersToShow As New List(Of VelmeMex.Libraries.Manufacturer)
+    Private _categoriesToShow As New List(Of VelmeMex.Models.Category)
 
 #End Region
 

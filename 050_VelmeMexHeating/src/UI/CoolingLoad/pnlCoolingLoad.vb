@@ -12,7 +12,7 @@ Namespace UI.CoolingLoad
 ''' merged with those of the panel shown, and commands it does not handle go to that panel.
 ''' </summary>
 Partial Public Class pnlCoolingLoad
-    Implements IDataChanger, IReceivesActions, IHasHelp, IHasToolSet, IRaisesGenericEvent
+    Implements IDataChanger, IReceivesActions, IHasHelp, IHasToolSet, IRaisesGenericEvent, INotifyOnTabActivate
 
 #Region "Fields"
     Private ReadOnly _Project As HeatingProject
@@ -311,8 +311,11 @@ Partial Public Class pnlCoolingLoad
         End Get
     End Property
 
-    Private Sub pnlCoolingLoad_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        If Visible Then ReloadTree()
+    ''' <summary>
+    ''' The tree follows the building each time the tab is shown.
+    ''' </summary>
+    Public Sub TabActivated() Implements INotifyOnTabActivate.TabActivated
+        ReloadTree()
     End Sub
 
 End Class
