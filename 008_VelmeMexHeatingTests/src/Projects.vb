@@ -57,6 +57,18 @@ Public Class Projects
         Assert.AreEqual(Project.SaveProjectResult.Ok, success)
     End Sub
 
+    <TestMethod> Public Sub SavedProjectOpensBack()
+        Dim file = Path.Combine(Path.GetTempPath, System.Guid.NewGuid.ToString & ".heatingproj")
+        Dim saved = CType(TestBed.Current.project, HeatingProject)
+        Assert.AreEqual(Project.SaveProjectResult.Ok, saved.Save(file))
+        saved.Unlock()
+        Dim result = Project.OpenProjectResult.Abort
+        Dim opened = CType(TestBed.Current.OpenProject(file, result), HeatingProject)
+        Assert.AreEqual(Project.OpenProjectResult.Ok, result)
+        Assert.AreEqual(saved.Manifolds.Count, opened.Manifolds.Count)
+        Assert.AreEqual(saved.Building.Floors.Count, opened.Building.Floors.Count)
+    End Sub
+
     <TestMethod> Public Sub ProjectDefaultValues()
         ' The default project must start with exactly four manifolds; changing the template's
         ' default manifolds breaks this.
