@@ -12,8 +12,8 @@ Namespace StraightSkeleton
 Public Class Skeleton
 
     ''' <summary>
-    ''' One roof face: the polygon of the face in 3D, starting with the edge's own ends, and the
-    ''' edge it rises from.
+    ''' One roof face: the polygon of the face in 3D, its skeleton points first and the edge's own
+    ''' ends (end, then start) last, and the edge it rises from.
     ''' </summary>
     Public Class OutputFace
         Public Property Points As List(Of Point)
@@ -280,6 +280,9 @@ Public Class Skeleton
             face.Add(New Point(current(0), current(1), current(2)))
         End While
         If Dist(current, startP) >= tol Then Return Nothing
+        ' The face is handed out walked the other way: its skeleton points from the start's side
+        ' to the end's, then the edge's end and start.
+        face.Reverse()
         Return face
     End Function
 End Class

@@ -9,15 +9,15 @@ Partial Public Class Vertex
     End Function
 
     ''' <summary>
-    ''' The foot of the perpendicular from this vertex on the plane, or Nothing when the plane has
-    ''' no normal.
+    ''' The point of the plane straight above or below this vertex (same X and Y), as a plan outline
+    ''' is lifted onto a roof face; Nothing when the plane has no normal or is vertical.
     ''' </summary>
     Public Function ProjectOn(plane As Plane) As Point
         If plane Is Nothing OrElse plane.Normal Is Nothing Then Return Nothing
         Dim n = plane.Normal.Normalized()
-        If n.Length = 0 OrElse Double.IsNaN(n.x) Then Return Nothing
-        Dim d = plane.GetDistance(Me)
-        Return New Point(X - n.x * d, Y - n.y * d, Z - n.z * d)
+        If n.Length = 0 OrElse Double.IsNaN(n.x) OrElse System.Math.Abs(n.z) < 0.000000001 Then Return Nothing
+        Dim a = plane.PointA
+        Return New Point(X, Y, a.Z - (n.x * (X - a.X) + n.y * (Y - a.Y)) / n.z)
     End Function
 
 End Class

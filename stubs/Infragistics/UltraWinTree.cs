@@ -286,7 +286,7 @@ namespace Infragistics.Win.UltraWinTree
         public Appearance SelectedAppearance { get; set; } = new Appearance();
         public Override Override { get; } = new Override();
         public UltraTreeNodeColumnSet ColumnSet { get; set; }
-        public UltraTreeNodeColumnSet ColumnSetResolved { get { return ColumnSet ?? Override.ColumnSet ?? Control?.ColumnSettings.RootColumnSet ?? Parent?.ColumnSetResolved; } }
+        public UltraTreeNodeColumnSet ColumnSetResolved { get { return ColumnSet ?? Override.ColumnSet ?? Control?.ColumnSettings.RootColumnSetIfAny ?? Parent?.ColumnSetResolved; } }
         public List<object> LeftImages { get; } = new List<object>();
         public List<object> RightImages { get; } = new List<object>();
         public string ToolTipText { get; set; }
@@ -413,7 +413,10 @@ namespace Infragistics.Win.UltraWinTree
     public class UltraTreeColumnSettings
     {
         public ColumnSetsCollection ColumnSets { get; } = new ColumnSetsCollection();
-        public UltraTreeNodeColumnSet RootColumnSet { get; set; }
+        // The root column set is made the first time it is asked for, so columns can be added to it at once.
+        UltraTreeNodeColumnSet _rootColumnSet;
+        public UltraTreeNodeColumnSet RootColumnSet { get { return _rootColumnSet ?? (_rootColumnSet = new UltraTreeNodeColumnSet()); } set { _rootColumnSet = value; } }
+        internal UltraTreeNodeColumnSet RootColumnSetIfAny { get { return _rootColumnSet; } }
         public LabelPosition LabelPosition { get; set; }
         public AllowCellEdit AllowCellEdit { get; set; }
         public DefaultableBoolean ShowSortIndicators { get; set; }

@@ -140,7 +140,7 @@ Public Class WallUpdater
     Private Function GetRoofFacesAbove(wall As Wall) As RoofFace()
         Return _
             roof.Faces.Where(Function(f) _
-                                 f.ToPolyline.GetIntersections(wall.GrossPolyline).Any(Function(i) i.Area > 0.1)) _
+                                 f.ToPolyline.GetIntersections(wall.GrossPolyline, True).Any(Function(i) i.Area > 0.1)) _
                                  .ToArray
 
     End Function

@@ -17,8 +17,8 @@ Namespace Tests
         Dim ridge = faces.SelectMany(Function(f) f.Points).Where(Function(p) p.Z > 0.001).
             Select(Function(p) $"({p.X:0.000}, {p.Y:0.000}, {p.Z:0.000})").Distinct.OrderBy(Function(s) s).ToList
         Assert.AreEqual("(2.500, 7.500, 2.500) (7.500, 2.500, 2.500) (7.500, 7.500, 2.500)", String.Join(" ", ridge))
-        ' Each face rises from its own edge: its first two points are the edge's ends, at height 0.
-        Assert.IsTrue(faces.All(Function(f) f.Points(0).Z = 0 AndAlso f.Points(1).Z = 0), String.Join(" | ", faces.Select(Function(f) String.Join(";", f.Points.Select(Function(p) $"{p.X:0.0},{p.Y:0.0},{p.Z:0.0}")))))
+        ' Each face rises from its own edge: its last two points are the edge's ends, at height 0.
+        Assert.IsTrue(faces.All(Function(f) f.Points(f.Points.Count - 1).Z = 0 AndAlso f.Points(f.Points.Count - 2).Z = 0), String.Join(" | ", faces.Select(Function(f) String.Join(";", f.Points.Select(Function(p) $"{p.X:0.0},{p.Y:0.0},{p.Z:0.0}")))))
     End Sub
 End Class
 End Namespace

@@ -85,7 +85,7 @@ Partial Public Class pnlCoolingLoad
             Case NodeType.Building
                 Return New pnlBuildingSummary(_Project).WithUpdatedResults()
             Case NodeType.Settings
-                Return New PropertyGrid With {.SelectedObject = _Project.CoolingSettings}
+                Return New pnlCoolingSettings(_Project)
             Case NodeType.Schedules
                 Return New pnlProjectSchedules(_Project)
             Case NodeType.Shadings

@@ -55,18 +55,22 @@ Partial Public Class pnlZonePsychrometry
         activeFlat.PsychrometryData.ErrorNo = 0
         _PsychrometryChartSegments.Clear()
         _PsychrometryResults.Clear()
-        AddPsychrometryLine1_2()
-        AddPsychrometryLine2_3()
-        AddPsychrometryLine3_0()
-        AddPsychrometryLine3_5()
-        AddPsychrometryLine4_5_or_4_8()
-        AddPsychrometryLine5_6()
-        AddPsychrometryLine6_7()
-        AddPsychrometryLine7_8()
-        AddPsychrometryLine8_9()
-        AddPsychrometryLine9_10()
-        AddPsychrometryLine10_0()
-        AddPsychrometryLine11_1()
+        ' -99 is the outdoor air's "no value" (no weather-file peak before a calculation): the
+        ' lines are drawn only once the outdoor air is known, as nOAW and nOAWB treat it.
+        If Not (nOADB < 0 Or nOARH < 0) Then
+            AddPsychrometryLine1_2()
+            AddPsychrometryLine2_3()
+            AddPsychrometryLine3_0()
+            AddPsychrometryLine3_5()
+            AddPsychrometryLine4_5_or_4_8()
+            AddPsychrometryLine5_6()
+            AddPsychrometryLine6_7()
+            AddPsychrometryLine7_8()
+            AddPsychrometryLine8_9()
+            AddPsychrometryLine9_10()
+            AddPsychrometryLine10_0()
+            AddPsychrometryLine11_1()
+        End If
 
         xGridChartSegments.Datasource = _PsychrometryChartSegments.ToList
         ListBox1.Items.Clear()
