@@ -41,8 +41,8 @@ Public Class Line
         LinexLine = ExtendBoth
         CrossingBoth = NoExtend
         OverLap = NoExtend
-        ''' <summary>Segment against segment: the intersection must lie within both.</summary>
-        Segment_Segment_Sub_LineIntersect = NoExtend
+        ''' <summary>Segment against segment taken as lines: the crossing of the two lines, each extended.</summary>
+        Segment_Segment_Sub_LineIntersect = ExtendBoth
     End Enum
 
     Public Enum FatteningDirection

@@ -133,7 +133,7 @@ namespace Infragistics.Win.UltraWinTabControl
     /// <summary>Common part of the tab control and the tab strip.</summary>
     public class UltraTabControlBase : TabControl, ISupportInitialize
     {
-        bool _syncing, _initializing;
+        bool _syncing, _initializing, _quiet;
         UltraTab _lastSelected;
         UltraTabSharedControlsPage _shared;
 
@@ -295,12 +295,15 @@ namespace Infragistics.Win.UltraWinTabControl
             var prev = _lastSelected;
             if (now == prev) return;
             _lastSelected = now;
+            if (_quiet) return;
             ActiveTabChanged?.Invoke(this, new ActiveTabChangedEventArgs(now, prev));
             SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(now, prev));
         }
 
         public void BeginInit() { _initializing = true; }
-        public void EndInit() { _initializing = false; SyncPages(); }
+        // The tab shown first when the designer's initialization ends is no change of tab: the
+        // forms' handlers run only after their constructors have made what they read.
+        public void EndInit() { _initializing = false; _quiet = true; try { SyncPages(); } finally { _quiet = false; } }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); SyncPages(); }
         public void PerformAction(UltraTabControlAction action) { if (action == UltraTabControlAction.SelectNextTab && SelectedIndex + 1 < TabCount) SelectedIndex++; if (action == UltraTabControlAction.SelectPreviousTab && SelectedIndex > 0) SelectedIndex--; }
     }

@@ -475,7 +475,7 @@ namespace Infragistics.Win.UltraWinToolbars
         {
             get
             {
-                var t = _tools.FirstOrDefault(x => x.Key == key);
+                var t = _tools.FirstOrDefault(x => x.Key == key) ?? _tools.FirstOrDefault(x => string.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase));
                 if (t == null) throw new KeyNotFoundException("Key not found: " + key);
                 return t;
             }

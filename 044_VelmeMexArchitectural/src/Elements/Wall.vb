@@ -759,8 +759,8 @@ Public Class Wall
         If a Is Nothing Then a = New UpdateWallGeometryArguments(True, True, True)
         If a.UpdateLines OrElse _LeftLine Is Nothing Then UpdateLines()
         _BoundingBox = New Box(New Geometry.Polyline() {GrossPolyline})
-        _BoundingBox.Bottom = AbsoluteBottom
-        _BoundingBox.Top = AbsoluteTop
+        _BoundingBox.ZMin = AbsoluteBottom
+        _BoundingBox.ZMax = AbsoluteTop
         UpdateGrips()
         If a.UpdateOverlaps AndAlso Floor IsNot Nothing AndAlso Floor.Building IsNot Nothing Then
             Floor.RemoveOverlaps(Me)
@@ -843,6 +843,11 @@ Public Class Wall
         pTo.Elements.Add(Me)
         _Grips.Add(pFrom)
         _Grips.Add(pTo)
+        ' Other walls snap to the ends of the faces and of the middle line, typed as GetPointType names them.
+        _SnapPoints = New List(Of aPoint) From {
+            New aPoint(LeftLine.FromPoint, Me, aPoint.PointType.WallLeftFromPoint), New aPoint(LeftLine.ToPoint, Me, aPoint.PointType.WallLeftToPoint),
+            New aPoint(RightLine.ToPoint, Me, aPoint.PointType.WallRightFromPoint), New aPoint(RightLine.FromPoint, Me, aPoint.PointType.WallRightToPoint),
+            New aPoint(MiddleLine.FromPoint, Me, aPoint.PointType.WallMiddleFromPoint), New aPoint(MiddleLine.ToPoint, Me, aPoint.PointType.WallMiddleToPoint)}
     End Sub
 
     ''' <summary>
@@ -946,8 +951,9 @@ Public Class Wall
     End Function
 
     Public Overrides Function IsPointInside(p As Point, Optional Threshold As Double = 0.05) As Boolean
-        If GrossPolyline.Includes(p) Then Return True
-        Return Lines2D.Any(Function(l) l.GetDistanceFromPoint(p) <= Threshold)
+        Dim inside = GrossPolyline.Includes(p) OrElse Lines2D.Any(Function(l) p.DistanceFromLine(l, True) <= Threshold)
+        ' The wall is cut in plan by its openings: a point over one of them picks the opening.
+        Return inside AndAlso Not GetOpenings().Any(Function(o) o.Polyline IsNot Nothing AndAlso o.Polyline.Includes(p))
     End Function
 
     Public Overrides Function IsInsideSelectionWindow(window As Box) As Boolean

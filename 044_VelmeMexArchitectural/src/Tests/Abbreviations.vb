@@ -115,12 +115,13 @@ Public Module Abbreviations
     End Property
 
     ''' <summary>
-    ''' The selected element when exactly one is selected, otherwise Nothing.
+    ''' The selected element when exactly one is selected, as the editing tools augment it (a
+    ''' room gives the program's own room object), otherwise Nothing.
     ''' </summary>
-    Public ReadOnly Property SelectedElement As Element
+    Public ReadOnly Property SelectedElement As Object
         Get
             Dim sel = bld.ActiveFloor.Selection
-            If sel.Count = 1 Then Return sel(0)
+            If sel.Count = 1 Then Return If(pnl.ExtraTools Is Nothing, sel(0), pnl.ExtraTools.GetAugmentedObject(sel(0), Nothing))
             Return Nothing
         End Get
     End Property
@@ -192,6 +193,8 @@ Public Module Abbreviations
     ''' Clicks the ribbon button of a building model tool, e.g. "Wall" clicks "WallTool".
     ''' </summary>
     Public Sub ClickTool(toolKey As String)
+        ' A new project shows its last ribbon tab: the tools are on the building model's.
+        If TypeOf VelmeMex.Tests.Abbreviations.frm.FocusedPanel IsNot pnlBuildingModel Then ClickBuildingModelRibbonTab()
         VelmeMex.Tests.Abbreviations.frm.ClickRibbonTool(toolKey)
     End Sub
 
@@ -248,21 +251,26 @@ Public Module Abbreviations
     End Sub
 
     ''' <summary>
-    ''' Starts the column tool. With snapToWalls, the "snap to walls and slabs" button is set to it.
+    ''' Starts the column tool. With snapToWalls, the snap buttons ("snap to walls and slabs" and
+    ''' "snap to columns") are set to it, so False places the column where clicked.
     ''' </summary>
     Public Function ClickColumnTool(Optional snapToWalls As Boolean? = Nothing) As Tools.Columns.ColumnTool
         ClickTool("Column")
-        If snapToWalls.HasValue AndAlso
-           VelmeMex.Tests.Abbreviations.GetRibbonStateButtonValue("ColumnSnapWall") <> snapToWalls.Value Then
-            VelmeMex.Tests.Abbreviations.ClickRibbonButton("ColumnSnapWall")
-        End If
+        For Each key In {"ColumnSnapWall", "ColumnSnapColumn"}
+            If snapToWalls.HasValue AndAlso
+               VelmeMex.Tests.Abbreviations.GetRibbonStateButtonValue(key) <> snapToWalls.Value Then
+                VelmeMex.Tests.Abbreviations.ClickRibbonButton(key)
+            End If
+        Next
         Return TryCast(pnl.ActiveTool, Tools.Columns.ColumnTool)
     End Function
 
     Public Sub ClickRoofTool(type As RoofType, state As RoofState)
         ClickTool("Roof")
-        VelmeMex.Tests.Abbreviations.ClickRibbonButton("RoofType" & type.ToString)
-        VelmeMex.Tests.Abbreviations.ClickRibbonButton("RoofState" & state.ToString)
+        ' The roof tool reads which option of each popup is checked, so the option is checked the
+        ' way a click in the popup does.
+        VelmeMex.Tests.Abbreviations.SetRibbonPopupMenuValue("RoofType", "RoofType" & type.ToString)
+        VelmeMex.Tests.Abbreviations.SetRibbonPopupMenuValue("RoofState", "RoofState" & state.ToString)
     End Sub
 
     ''' <summary>
@@ -393,18 +401,19 @@ Public Module Abbreviations
     End Sub
 
     ''' <summary>
-    ''' Clicks the corners of a box counter-clockwise from (x, y). With offset, width and height
-    ''' are the sides of the box; without, they are the coordinates of the opposite corner. With
-    ''' connect, the first corner is clicked again at the end, which closes the outline.
+    ''' Clicks the corners of a box clockwise from (x, y), so that walls drawn in Left mode lie
+    ''' inside the box. With offset, width and height are the sides of the box; without, they are
+    ''' the coordinates of the opposite corner. With connect, the first corner is clicked again at
+    ''' the end, which closes the outline.
     ''' </summary>
     Public Sub ClickBoxPoints(x As Double, y As Double, width As Double, height As Double,
                               Optional offset As Boolean = True, Optional connect As Boolean = True)
         Dim x2 As Double = If(offset, x + width, width)
         Dim y2 As Double = If(offset, y + height, height)
         Click(x, y)
-        Click(x2, y)
-        Click(x2, y2)
         Click(x, y2)
+        Click(x2, y2)
+        Click(x2, y)
         If connect Then Click(x, y)
     End Sub
 
@@ -478,7 +487,7 @@ Public Module Abbreviations
     ''' through the property grid, as if the user had typed the value.
     ''' </summary>
     Public Sub SetPropertyGridValue(propertyName As String, value As Object)
-        Dim target As Object = If(SelectedElement, CObj(bld.ActiveFloor))
+        Dim target As Object = If(bld.ActiveFloor.Selection.Count = 1, bld.ActiveFloor.Selection(0), CObj(bld.ActiveFloor))
         Dim oldValue As Object = Nothing
         Dim prop = target.GetType.GetProperty(propertyName)
         If prop IsNot Nothing Then oldValue = prop.GetValue(target)

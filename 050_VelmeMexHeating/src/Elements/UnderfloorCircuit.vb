@@ -1566,7 +1566,7 @@ Namespace Elements
             ' status returns both points regardless.
             If status <> ConnectionPoint.Status.Free OrElse SupplyPipe Is Nothing Then
                 If SupplyConnectionPoint IsNot Nothing Then
-                    supplyPoint = New ConnectionPoint(SupplyConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HotInputSupply,
+                    supplyPoint = New ConnectionPoint(SupplyConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HeatingWaterSupply,
                         Piping.Products.ModelConnection.Directions.Up, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
                 End If
             End If
@@ -1575,7 +1575,7 @@ Namespace Elements
             Dim returnPoint As ConnectionPoint = Nothing
             If status <> ConnectionPoint.Status.Free OrElse ReturnPipe Is Nothing Then
                 If ReturnConnectionPoint IsNot Nothing Then
-                    returnPoint = New ConnectionPoint(ReturnConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HotOutputReturn,
+                    returnPoint = New ConnectionPoint(ReturnConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HeatingWaterReturn,
                         Piping.Products.ModelConnection.Directions.Down, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
                 End If
             End If
@@ -2186,7 +2186,7 @@ Namespace Elements
                 lineF.AddZ(Floor.Elevation)
 
                 fromConnectionPort = New Piping.Products.ConnectionPort(lineF, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Up,
-                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HotInputSupply,
+                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HeatingWaterSupply,
                                                                                 System.Drawing.Color.Red, "", Nothing, Nothing, 0.08)
 
                 _PipeLinks.Add(New PipeLink(Me, fromConnectionPort, Nothing, SupplyPipe, Nothing))
@@ -2200,7 +2200,7 @@ Namespace Elements
                 lineT.AddZ(Floor.Elevation)
 
                 toConnectionPort = New Piping.Products.ConnectionPort(lineT, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Down,
-                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HotOutputReturn,
+                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HeatingWaterReturn,
                                                                                 System.Drawing.Color.Blue, "", fromConnectionPort, Nothing, 0.08)
 
                 ' _PipeLinks.FirstItem is the supply link added just above, and the return link is

@@ -29,6 +29,7 @@ Namespace Tools
                 {GetType(Heating.Elements.HeatRecoveryVentilator), "HRV"},
                 {GetType(Heating.Elements.PipeRoute), "UF"},
                 {GetType(Heating.Elements.Radiator), "RAD"},
+                {GetType(Heating.Elements.UFHSlab), "UFHSlab"},
                 {GetType(Heating.Elements.UnderfloorCircuit), "UFH"}
             }
             If prefixes.ContainsKey(type) Then

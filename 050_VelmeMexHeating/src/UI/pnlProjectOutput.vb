@@ -71,22 +71,22 @@ Partial Public Class pnlProjectOutput
         ReportsTree.CheckBoxes = True
         Dim root = FolderNode("Folder-Root", L("Project", "Μελέτη"))
         ReportsTree.Nodes.Add(root)
-        root.Nodes.Add(SectionNode("Cover", New Cover(_Project.Name)))
-        root.Nodes.Add(SectionNode("TOC", New TOC(L("Table of contents", "Πίνακας περιεχομένων"))))
-        root.Nodes.Add(SectionNode("ProjectData", New HeatingReports.ProjectData(_Document, _Project)))
+        root.Nodes.Add(SectionNode("Cover", L("Cover", "Εξώφυλλο"), Function() New Cover(_Project.Name)))
+        root.Nodes.Add(SectionNode("TOC", L("Table of contents", "Πίνακας περιεχομένων"), Function() New TOC(L("Table of contents", "Πίνακας περιεχομένων"))))
+        root.Nodes.Add(SectionNode("ProjectData", L("Project Data", "Δεδομένα Μελέτης"), Function() New HeatingReports.ProjectData(_Document, _Project)))
         root.Nodes.Add(GetHeatLossesNodes())
         root.Nodes.Add(GetUnderfloorNodes())
         root.Nodes.Add(GetFolder("Folder-OnepipeCalculations", L("Part 3, Circuit Hydronic calculations, Balancing", "Μέρος 3, Υδραυλικός υπολογισμός κυκλωμάτων, Εξισορρόπηση"),
-                                 SectionNode("OnePipeCircuits", New HeatingReports.OnePipeCircuits(_Document, _Project)),
-                                 SectionNode("OnePipeCalculations", New HeatingReports.OnePipeCalculations(_Document, _Project))))
+                                 SectionNode("OnePipeCircuits", L("List of hydronic circuits list per manifold", "Κατάσταση υδρονικών κυκλωμάτων ανά συλλέκτη"), Function() New HeatingReports.OnePipeCircuits(_Document, _Project)),
+                                 SectionNode("OnePipeCalculations", L("Hydronic circuit analytical calculation sheet", "Φύλλο αναλυτικού υπολογισμού υδρονικού κυκλώματος"), Function() New HeatingReports.OnePipeCalculations(_Document, _Project))))
         root.Nodes.Add(GetFolder("Folder-Riser", L("Part 4, Riser Hydronic calculations", "Μέρος 4, Υδραυλικοί υπολογισμοί κατακόρυφου"),
-                                 SectionNode("ListOfPipeBranches", New HeatingReports.ListOfPipeBranches(_Document, _Project)),
-                                 SectionNode("LocalResistancesPerBranch", New HeatingReports.LocalResistancesPerBranch(_Document, _Project)),
-                                 SectionNode("ListOfBranchesSourceToEmitter", New HeatingReports.ListOfBranchesSourceToEmitter(_Document, _Project))))
+                                 SectionNode("ListOfPipeBranches", L("List of pipe branches", "Κατάσταση με κλάδους σωλήνων"), Function() New HeatingReports.ListOfPipeBranches(_Document, _Project)),
+                                 SectionNode("LocalResistancesPerBranch", L("Local resistances and Pressure Drop per pipe-branch", "Τοπικές αντιστάσεις και Πτώση Πίεσης ανά κλάδο σωλήνα"), Function() New HeatingReports.LocalResistancesPerBranch(_Document, _Project)),
+                                 SectionNode("ListOfBranchesSourceToEmitter", L("Branch losses from source to emitter", "Απώλειες κλάδων από πηγή έως εκπομπό"), Function() New HeatingReports.ListOfBranchesSourceToEmitter(_Document, _Project))))
         root.Nodes.Add(GetFolder("Folder-BOQ", L("Part 5, Bill of Quantities", "Μέρος 5, Προμετρήσεις  "),
-                                 SectionNode("BOQBrief", New HeatingReports.BOQBrief(_Document, _Project)),
-                                 SectionNode("BOQAnalytical", New HeatingReports.BOQAnalytical(_Document, _Project)),
-                                 SectionNode("BOQBriefWithPictures", New HeatingReports.BOQBriefWithPictures(_Document, _Project))))
+                                 SectionNode("BOQBrief", L("Project bill of quantities", "Συνοπτική προμέτρηση υλικών έργου"), Function() New HeatingReports.BOQBrief(_Document, _Project)),
+                                 SectionNode("BOQAnalytical", L("Project list of materials", "Αναλυτική προμέτρηση υλικών έργου"), Function() New HeatingReports.BOQAnalytical(_Document, _Project)),
+                                 SectionNode("BOQBriefWithPictures", L("Project bill of quantities with pictures", "Συνοπτική προμέτρηση υλικών έργου με εικόνες"), Function() New HeatingReports.BOQBriefWithPictures(_Document, _Project))))
         root.Nodes.Add(GetEquipmentNodes())
         root.Nodes.Add(GetPipeAccessoriesNodes())
         root.Nodes.Add(GetRadiatorAccessoriesNodes())
@@ -102,43 +102,40 @@ Partial Public Class pnlProjectOutput
 
     Private Function GetHeatLossesNodes() As TreeNode
         Dim isEN12831 = _Project.HeatingSettings.HeatLossStandard = CentralHeating.HeatLoadCalculationStandard.EN12831
-        Dim conTypes = _Project.Building.ConstructionTypes.ToList
         Dim nodes As New List(Of TreeNode)
         ' The Greek technical description of the heating installation has no English text.
         If Application.Current.Language.Equals("Greek", StringComparison.OrdinalIgnoreCase) Then
-            nodes.Add(SectionNode("TexnikhPerigrafh", New HeatingReports.TexnikhPerigrafh(_Document, _Project)))
+            nodes.Add(SectionNode("TexnikhPerigrafh", "Τεχνική περιγραφή συστήματος θέρμανσης", Function() New HeatingReports.TexnikhPerigrafh(_Document, _Project)))
         End If
-        nodes.Add(SectionNode("ConMaterials", New HeatingReports.ConMaterials(_Document, _Project)))
-        nodes.Add(SectionNode("ConTypes", New HeatingReports.ConTypes(_Document, conTypes, _Project)))
-        nodes.Add(SectionNode("ConTypesDetails", New HeatingReports.ConTypesDetails(_Document, conTypes, New VectorDraw.Professional.vdObjects.vdDocument(), _Project)))
-        nodes.Add(SectionNode("Openings", New HeatingReports.Openings(_Document, _Project)))
+        nodes.Add(SectionNode("ConMaterials", L("List of Construction materials of a project", "Κατάσταση Δομικών Υλικών Εργου"), Function() New HeatingReports.ConMaterials(_Document, _Project)))
+        nodes.Add(SectionNode("ConTypes", L("List of Construction Types of a project", "Κατάσταση Δομικών Στοιχείων Εργου"), Function() New HeatingReports.ConTypes(_Document, _Project.Building.ConstructionTypes.ToList, _Project)))
+        nodes.Add(SectionNode("ConTypesDetails", L("Construction type calculation sheet", "Φύλλο υπολογισμού Δομικού Στοιχείου"), Function() New HeatingReports.ConTypesDetails(_Document, _Project.Building.ConstructionTypes.ToList, New VectorDraw.Professional.vdObjects.vdDocument(), _Project)))
+        nodes.Add(SectionNode("Openings", L("Openings", "Ανοίγματα"), Function() New HeatingReports.Openings(_Document, _Project)))
         If isEN12831 Then
-            nodes.Add(SectionNode("HeatLossesListEN12831", New HeatingReports.HeatLossesListEN12831(_Document, _Project)))
-            nodes.Add(SectionNode("CalculationSheetEN12831", New HeatingReports.HeatLoad.CalculationSheetEN12831(_Document, _Project)))
+            nodes.Add(SectionNode("HeatLossesListEN12831", L("Heat Losses List per apartment", "Κατάσταση Θερμικών Απωλειών ανά Διαμέρισμα"), Function() New HeatingReports.HeatLossesListEN12831(_Document, _Project)))
+            nodes.Add(SectionNode("CalculationSheetEN12831", L("Room Heat Load calculation report acc. to EN12831", "Φύλλα υπολογισμού θερμικού φορτίου χώρων κατά EN12831"), Function() New HeatingReports.HeatLoad.CalculationSheetEN12831(_Document, _Project)))
         Else
-            nodes.Add(SectionNode("HeatLossesListDIN4701", New HeatingReports.HeatLossesListDIN4701(_Document, _Project)))
-            nodes.Add(SectionNode("HeatLossesDetailsDIN4701", New HeatingReports.HeatLossesDetailsDIN4701(_Document, _Project)))
+            nodes.Add(SectionNode("HeatLossesListDIN4701", L("Heat Losses List per apartment", "Κατάσταση Θερμικών Απωλειών ανά Διαμέρισμα"), Function() New HeatingReports.HeatLossesListDIN4701(_Document, _Project)))
+            nodes.Add(SectionNode("HeatLossesDetailsDIN4701", L("Room Heat Load calculation report acc. to DIN4701", "Φύλλα υπολογισμού θερμικού φορτίου χώρων κατά DIN4701"), Function() New HeatingReports.HeatLossesDetailsDIN4701(_Document, _Project)))
         End If
-        nodes.Add(SectionNode("ThermalBridges", New HeatingReports.ThermalBridges(_Document, _Project)))
+        nodes.Add(SectionNode("ThermalBridges", L("Thermal bridges", "Θερμογέφυρες υπόμνημα"), Function() New HeatingReports.ThermalBridges(_Document, _Project)))
         Return GetFolder("Folder-HeatLosses", L("Part 1, Heat losses", "Μέρος 1, Θερμικές απώλειες"), nodes.ToArray)
     End Function
 
     Private Function GetUnderfloorNodes() As TreeNode
         Return GetFolder("Folder-Underfloor", L("Part 2, Underfloor Heating calculations", "Μέρος 2, Υπολογισμοί ενδοδαπέδιας θέρμανσης"),
-                         SectionNode("FloorHeatRooms", New HeatingReports.FloorHeatRooms(_Document, _Project)),
-                         SectionNode("FloorHeatFlats", New HeatingReports.FloorHeatFlats(_Document, _Project)),
-                         SectionNode("FloorHeatCalculations", New HeatingReports.FloorHeatCalculations(_Document, _Project)))
+                         SectionNode("FloorHeatRooms", L("List of underfloor circuits per room", "Κατάσταση με ενδοδαπέδια κυκλώματα ανά δωμάτιο"), Function() New HeatingReports.FloorHeatRooms(_Document, _Project)),
+                         SectionNode("FloorHeatFlats", L("List of underfloor circuits per flat ", "Κατάσταση ενδοδαπέδιων κυκλωμάτων ανά Διαμέρισμα"), Function() New HeatingReports.FloorHeatFlats(_Document, _Project)),
+                         SectionNode("FloorHeatCalculations", L("Underfloor circuit calculation sheet", "Φύλλο υπολογισμού ενδοδαπέδιου κυκλώματος"), Function() New HeatingReports.FloorHeatCalculations(_Document, _Project)))
     End Function
 
     Private Function GetEquipmentNodes() As TreeNode
-        Dim office = _Project.ReportSettings.Office
-        Dim name = _Project.Name
         Return GetFolder("Folder-Equipment", L("Part 6, Heating Equipment", "Μέρος 6, Εξοπλισμός Θέρμανσης"),
-                         SectionNode("RadiatorsList", New ProductReports.RadiatorsList(_Document, Tables(Categories.Panel), office, name)),
-                         SectionNode("FCUsList", New ProductReports.FCUsList(_Document, Tables(Categories.FCU), office, name)),
-                         SectionNode("HeatPumpsList", New ProductReports.HeatPumpsList(_Document, Tables(Categories.HeatPump), office, name)),
-                         SectionNode("RigidPipesList", New PipingReports.PipesList(_Document, Tables(Categories.RigidPipe), office, name)),
-                         SectionNode("FlexiblePipesList", New PipingReports.PipesList(_Document, Tables(Categories.FlexiblePipe), office, name)))
+                         SectionNode("RadiatorsList", L("Radiators family data sheet", "Φύλλο δεδομένων οικογένειας Θερμαντικών σωμάτων"), Function() New ProductReports.RadiatorsList(_Document, Tables(Categories.Panel), _Project.ReportSettings.Office, _Project.Name)),
+                         SectionNode("FCUsList", L("Fan coil units family data Sheet", "Φύλλο δεδομένων οικογένειας Μονάδων Ανεμιστήρα-Στοιχείου"), Function() New ProductReports.FCUsList(_Document, Tables(Categories.FCU), _Project.ReportSettings.Office, _Project.Name)),
+                         SectionNode("HeatPumpsList", L("Heat Pumps family data sheet", "Φύλλο δεδομένων οικογένειας Αντλιών Θερμότητας"), Function() New ProductReports.HeatPumpsList(_Document, Tables(Categories.HeatPump), _Project.ReportSettings.Office, _Project.Name)),
+                         SectionNode("RigidPipesList", L("Rigid Pipes family data sheet ", "Φύλλο δεδομένων οικογένειας Ευθύγραμμων Σωλήνων"), Function() New PipingReports.PipesList(_Document, Tables(Categories.RigidPipe), _Project.ReportSettings.Office, _Project.Name)),
+                         SectionNode("FlexiblePipesList", L("Flexible Pipes family data sheet ", "Φύλλο δεδομένων οικογένειας Ευκαμπτων Σωλήνων"), Function() New PipingReports.PipesList(_Document, Tables(Categories.FlexiblePipe), _Project.ReportSettings.Office, _Project.Name)))
     End Function
 
     Private Function Tables(category As Categories) As IList(Of ModelTable)
@@ -202,31 +199,26 @@ Partial Public Class pnlProjectOutput
     End Function
 
     Private Function AccessoriesNode(key As String, title As String, families As IList(Of ModelTable)) As TreeNode
-        Dim section As New PipingReports.PipeAccessoriesList(_Document, families, _Project.ReportSettings.Office, _Project.Name)
-        section.Title = title
-        Dim node = SectionNode(key, section)
-        node.Text = $"{title} ({families.Count})"
-        Return node
+        Return SectionNode(key, $"{title} ({families.Count})",
+                           Function() New PipingReports.PipeAccessoriesList(_Document, families, _Project.ReportSettings.Office, _Project.Name) With {.Title = title})
     End Function
 
     Private Function GetClimatisationNodes() As TreeNode
-        Dim months = _Project.CoolingSettings.SimulationMonths
-        Dim flats = _Project.Building.Flats.ToList
         Dim nodes As New List(Of TreeNode)
         If _Project.Location IsNot Nothing Then
-            nodes.Add(SectionNode("SolarHeatGainFactors", New WeatherReports.SolarHeatGainFactors(_Document, _Project.Location, months, _Project.Units, _Project.Name)))
-            nodes.Add(SectionNode("OutsideAirConditions", New WeatherReports.OutsideAirConditions(_Document, _Project.Location, months, _Project.Units, _Project.Name)))
-            nodes.Add(SectionNode("SolarAirTemperatures", New WeatherReports.SolarAirTemperatures(_Document, _Project.Location, months, _Project.Units, _Project.Name)))
+            nodes.Add(SectionNode("SolarHeatGainFactors", L("Weather file, Solar Heat Gain Factore (SHGF)", "Αρχείο καιρού, Συντελεστές ηλιακού θερμικού κέρδους (SHGF)"), Function() New WeatherReports.SolarHeatGainFactors(_Document, _Project.Location, _Project.CoolingSettings.SimulationMonths, _Project.Units, _Project.Name)))
+            nodes.Add(SectionNode("OutsideAirConditions", L("Weather file, Outside air conditions", "Αρχείο καιρού, Συνθήκες εξωτερικού αέρα"), Function() New WeatherReports.OutsideAirConditions(_Document, _Project.Location, _Project.CoolingSettings.SimulationMonths, _Project.Units, _Project.Name)))
+            nodes.Add(SectionNode("SolarAirTemperatures", L("Weather file, Solar-air temperatures (Te)", "Αρχείο καιρού, Ισοδύναμες θερμοκρασίες αέρα (Te)"), Function() New WeatherReports.SolarAirTemperatures(_Document, _Project.Location, _Project.CoolingSettings.SimulationMonths, _Project.Units, _Project.Name)))
         End If
-        nodes.Add(SectionNode("TimeSchedules", New CoolingReports.TimeSchedules(_Document, _Project)))
-        nodes.Add(SectionNode("ExternalShades", New CoolingReports.ExternalShades(_Document, _Project)))
-        nodes.Add(SectionNode("ExternalLoads", New CoolingReports.ExternalLoads(_Document, _Project)))
-        nodes.Add(SectionNode("InternalLoads", New CoolingReports.InternalLoads(_Document, _Project, flats)))
-        nodes.Add(SectionNode("AirLoads", New CoolingReports.AirLoads(_Document, _Project, _Project.Flats)))
-        nodes.Add(SectionNode("ZoneSummary", New CoolingReports.ZoneSummary(_Document, _Project)))
-        nodes.Add(SectionNode("CoolingLoadProfiles", New CoolingReports.CoolingLoadProfiles(_Document, _Project, flats)))
-        nodes.Add(SectionNode("ZoneAndRoomsPeaks", New CoolingReports.ZoneAndRoomsPeaks(_Document, _Project, _Project.Flats, Cooling.AshraeCalculationExtensions.CoolingLoadType.CoilLoad)))
-        nodes.Add(SectionNode("HeatGainsAndCoolingLoads", New CoolingReports.HeatGainsAndCoolingLoads(_Document, _Project, _Project.Rooms, months)))
+        nodes.Add(SectionNode("TimeSchedules", L("Project Time Schedules", "Χρονο-προγράμματα Έργου"), Function() New CoolingReports.TimeSchedules(_Document, _Project)))
+        nodes.Add(SectionNode("ExternalShades", L("External shades", "Τύποι εξωτερικών σκιάστρων"), Function() New CoolingReports.ExternalShades(_Document, _Project)))
+        nodes.Add(SectionNode("ExternalLoads", L("External loads", "Εξωτερικά φορτία"), Function() New CoolingReports.ExternalLoads(_Document, _Project)))
+        nodes.Add(SectionNode("InternalLoads", L("Internal Loads", "Εσωτερικά φορτία"), Function() New CoolingReports.InternalLoads(_Document, _Project, _Project.Building.Flats.ToList)))
+        nodes.Add(SectionNode("AirLoads", L("Air loads", "Φορτία αέρα"), Function() New CoolingReports.AirLoads(_Document, _Project, _Project.Flats)))
+        nodes.Add(SectionNode("ZoneSummary", L("Zone Thermal/Cooling Load Summary Tables", "Πίνακες Συγκεντρωτικών Στοιχείων Θερμικών/Ψυκτικών Φορτίων Ζωνών"), Function() New CoolingReports.ZoneSummary(_Document, _Project)))
+        nodes.Add(SectionNode("CoolingLoadProfiles", L("Cooling load profile - Peak analysis", "Προφίλ ψυκτικού φορτίου (cooling  load profile) - Ανάλυση κορυφής"), Function() New CoolingReports.CoolingLoadProfiles(_Document, _Project, _Project.Building.Flats.ToList)))
+        nodes.Add(SectionNode("ZoneAndRoomsPeaks", L("Peak coil cooling load", "Κορυφές ψυκτικών φορτίων χώρου"), Function() New CoolingReports.ZoneAndRoomsPeaks(_Document, _Project, _Project.Flats, Cooling.AshraeCalculationExtensions.CoolingLoadType.CoilLoad)))
+        nodes.Add(SectionNode("HeatGainsAndCoolingLoads", L("Room Heat gains and Cooling loads -Hour analysis", "Θερμικά κέρδη και Ψυκτικά φορτία Δωματίου-Ωριαία ανάλυση"), Function() New CoolingReports.HeatGainsAndCoolingLoads(_Document, _Project, _Project.Rooms, _Project.CoolingSettings.SimulationMonths)))
         Return GetFolder("Folder-Climatisation", L("Part 10, Climatisation", "Μέρος 10, Κλιματισμός"), nodes.ToArray)
     End Function
 
@@ -241,10 +233,12 @@ Partial Public Class pnlProjectOutput
     End Function
 
     ''' <summary>
-    ''' The node's name is the key kept in the saved selection; its text is the section's title.
+    ''' The node's name is the key kept in the saved selection. The section is made only when the
+    ''' document is produced, so the tree opens also when a section's data (e.g. the weather
+    ''' file) is not there yet.
     ''' </summary>
-    Private Shared Function SectionNode(key As String, section As Section) As TreeNode
-        Return New TreeNode(section.Title) With {.Name = key, .Tag = section, .ImageKey = "Report", .SelectedImageKey = "Report"}
+    Private Shared Function SectionNode(key As String, text As String, create As Func(Of Section)) As TreeNode
+        Return New TreeNode(text) With {.Name = key, .Tag = create, .ImageKey = "Report", .SelectedImageKey = "Report"}
     End Function
 
     ''' <summary>
@@ -295,8 +289,8 @@ Partial Public Class pnlProjectOutput
     ''' </summary>
     Private Sub UpdateDocumentSections()
         _Document.Sections.Clear()
-        For Each node In Treeview.GetAllNodes(ReportsTree).Where(Function(n) n.Checked AndAlso TypeOf n.Tag Is Section)
-            Dim s = CType(node.Tag, Section)
+        For Each node In Treeview.GetAllNodes(ReportsTree).Where(Function(n) n.Checked AndAlso TypeOf n.Tag Is Func(Of Section))
+            Dim s = CType(node.Tag, Func(Of Section)).Invoke()
             s.ForceEvenPageCount = _Project.ReportSettings.BothSidesPrinting
             _Document.Sections.Add(s)
         Next

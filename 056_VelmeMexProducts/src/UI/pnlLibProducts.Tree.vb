@@ -64,7 +64,12 @@ Namespace UI
             Select Case True
                 Case TypeOf node.Tag Is Categories
                     Dim c As Categories = CType(node.Tag, Categories)
-                    Dim [lib] As ProductsLibrary = Manager.Instance.GetCachedLibrary(c, LibraryType.ProductsLibary, _units)
+                    Dim [lib] As ProductsLibrary = Nothing
+                    Try
+                        [lib] = Manager.Instance.GetCachedLibrary(c, LibraryType.ProductsLibary, _units)
+                    Catch ex As FileNotFoundException
+                        ' A category whose library file is not installed shows no library node.
+                    End Try
                     If [lib] IsNot Nothing Then
                         Dim lNode As TreeNode = node.Nodes.Add("L:" & CInt([lib].Type), Manager.Instance.GetLocalizedCategoryName(c))
                         lNode.Tag = [lib]

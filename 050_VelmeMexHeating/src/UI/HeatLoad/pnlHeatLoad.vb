@@ -13,7 +13,7 @@ Namespace UI.HeatLoad
 ''' selected room, the heating settings, or the list of rooms below the selected node.
 ''' </summary>
 Partial Public Class pnlHeatLoad
-    Implements IDataChanger, IReceivesActions, IHasHelp, IHasToolSet, ILocalizable
+    Implements IDataChanger, IReceivesActions, IHasHelp, IHasToolSet, ILocalizable, INotifyOnTabActivate
 
 #Region "Contact type buttons"
     ''' <summary>
@@ -344,11 +344,10 @@ Partial Public Class pnlHeatLoad
 #End Region
 
     ''' <summary>
-    ''' On showing, the surfaces are discovered again if the building changed since the last
+    ''' On activating the tab, the surfaces are discovered again if the building changed since the last
     ''' discovery, the loads are calculated and the tree is rebuilt.
     ''' </summary>
-    Private Sub pnlHeatLoad_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        If Not Visible Then Return
+    Public Sub TabActivated() Implements INotifyOnTabActivate.TabActivated
         If _Project.HeatingSettings.HeatLoadElementsHash <> BuildingHash() Then
             RediscoverSurfaces()
         Else
