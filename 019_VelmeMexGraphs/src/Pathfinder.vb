@@ -9,8 +9,9 @@ Public Class Pathfinder
     End Sub
 
     ''' <summary>
-    ''' The nodes of the shortest path from source to target, both included, or Nothing when the
-    ''' target cannot be reached. Links to nodes outside the list are not followed.
+    ''' The nodes of the shortest path, both ends included, read back from target to source (the
+    ''' polygon detector asks for (node2, node1) to get node1 first), or Nothing when the target
+    ''' cannot be reached. Links to nodes outside the list are not followed.
     ''' </summary>
     Public Function dijkstra(source As Node, target As Node) As List(Of Node)
         If source Is Nothing OrElse target Is Nothing Then Return Nothing
@@ -50,7 +51,7 @@ Public Class Pathfinder
         Dim s = target
         While s IsNot source
             s = prev(s)
-            path.Insert(0, s)
+            path.Add(s)
         End While
         Return path
     End Function
