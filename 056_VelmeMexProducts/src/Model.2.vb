@@ -52,8 +52,8 @@ Public Enum Domain
     ''' Specifies that the component belongs to piping domain.
     ''' </summary>
     Piping
-    ''' <summary>Other domains the piping tools name: water supply (hydraulics) is plumbing, cooling is air conditioning; drainage has its own.</summary>
-    Hydraulics = Plumbing
+    ''' <summary>Other domains the piping tools name: hydraulics is the hot-water heating the heating program's pipe tools draw, cooling is air conditioning; drainage has its own.</summary>
+    Hydraulics = Heating
     Cooling = AirConditioning
     Drainage = 10
 End Enum

@@ -282,6 +282,21 @@ Namespace Elements
         End Property
 
         ''' <summary>
+        ''' The model's data sheet link and web search text, shown in the property grid.
+        ''' </summary>
+        Public ReadOnly Property ModelURL As String
+            Get
+                Return ProductModel?.ModelURL
+            End Get
+        End Property
+
+        Public ReadOnly Property ModelGSearch As String
+            Get
+                Return ProductModel?.ModelGSearch
+            End Get
+        End Property
+
+        ''' <summary>
         ''' Length of the model [mm].
         ''' </summary>
         Public ReadOnly Property Length As Double
@@ -974,6 +989,9 @@ Namespace Elements
             If ProductModel IsNot Nothing Then
                 Dim pwp = New PipeLink(Me, ConnectionPortInletOnModel, InletAccessories, GetIncomingPipes.FirstOrDefault)
                 Dim psp = New PipeLink(Me, ConnectionPortOutletOnModel, OutletAccessories, GetOutgoingPipes.FirstOrDefault)
+                ' The inlet takes the heating water supply and the outlet gives back the return, whatever
+                ' medium the model names its ports with (Water/Heating, H_IN/H_OUT), so the two pair up.
+                pwp.PortOnElement.PipeFluid = PipeRunningFluid.HeatingWaterSupply : psp.PortOnElement.PipeFluid = PipeRunningFluid.HeatingWaterReturn
                 If pwp.CanBePairedWith(psp) Then psp.Pair = pwp
                 _PipeLinks.Add(pwp)
                 _PipeLinks.Add(psp)

@@ -553,7 +553,7 @@ Namespace Elements
         ''' result is Nothing for an empty sequence or when nothing lies in range. The initial dmin
         ''' also caps the search when offset exceeds it.
         ''' </summary>
-        Public Function GetClosest(points As IEnumerable(Of ConnectionPoint), offset As Double) As ConnectionPoint
+        Public Overloads Function GetClosest(points As IEnumerable(Of ConnectionPoint), offset As Double) As ConnectionPoint
             Dim dmin As Double = 99999999
             Dim result As ConnectionPoint = Nothing
 

@@ -744,7 +744,8 @@ Namespace Elements
       Dim l As IEnumerable(Of ConnectionPipe) = Building.Elements.Where(Function(e) e.GetType.IsSubclassOf(GetType(ConnectionPipe))).
                                                  Cast(Of ConnectionPipe)().
                                                  Where(Function(cp) cp.PipeRoute Is Me)
-      If pipeFluid <> PipeRunningFluid.Undefined Then
+      ' Undefined and All (every fluid) take the pipes of any fluid.
+      If pipeFluid <> PipeRunningFluid.Undefined AndAlso pipeFluid <> PipeRunningFluid.All Then
         l = l.Where(Function(cp) cp.PipeFluid = pipeFluid)
       End If
       Return New ExtendedList(Of ConnectionPipe)(l.ToList)

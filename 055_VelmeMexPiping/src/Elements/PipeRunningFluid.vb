@@ -25,8 +25,6 @@ Public Enum PipeRunningFluid
    AirSupply = 101
    All = 102
    Both = 103
-   Cold = 104
-   ColdWater = 105
    DCW = 106
    DHW = 107
    Exhaust_Air = 108
@@ -36,9 +34,6 @@ Public Enum PipeRunningFluid
    Hot = 112
    HotInputSupply = 113
    HotOutputReturn = 114
-   HotWater = 115
-   HotWaterReturn = 116
-   HotWaterSupply = 117
    Hot_Gas = 118
    H_IN = 119
    H_OUT = 120
@@ -49,17 +44,26 @@ Public Enum PipeRunningFluid
    RefrigerantLiquid = 125
    Refrigerant_Gas = 126
    Refrigerant_Liquid = 127
-   [Return] = 128
    Return_Air = 129
    SolarBoilerWaterCool = 130
    SolarBoilerWaterWarm = 131
    Steam = 132
-   Supply = 133
    Supply_Air = 134
    Unknown = 135
    VENTILATION_Collecting_Air = 136
    VENTILATION_Supply_Air = 137
-   Warm = 138
    Water = 139
+   ' The heating tools name the supply (red) and return (blue) water Warm/HotWater/Supply and
+   ' Cold/ColdWater/Return: those names stand for HeatingWaterSupply and HeatingWaterReturn.
+   ' They come last and in this order, so that a value's name (ToString) stays HeatingWaterSupply
+   ' and HeatingWaterReturn.
+   Cold = HeatingWaterReturn
+   ColdWater = HeatingWaterReturn
+   HotWater = HeatingWaterSupply
+   HotWaterReturn = HeatingWaterReturn
+   HotWaterSupply = HeatingWaterSupply
+   Supply = HeatingWaterSupply
+   [Return] = HeatingWaterReturn
+   Warm = HeatingWaterSupply
 End Enum
 End Namespace

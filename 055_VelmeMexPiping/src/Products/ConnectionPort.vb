@@ -31,8 +31,9 @@ Namespace Products
             Fitting
             HeatEmitter
             HeatGenerator
-            SocketFree
-            PlumbingFixture
+            ' A radiator's socket and a fan coil's terminal are heat emitter ports.
+            SocketFree = HeatEmitter
+            PlumbingFixture = 11
             FanCoilUnitPlenumBox
             AirDiffuserPlenumBox
             WaterHeater
@@ -46,9 +47,10 @@ Namespace Products
             SecondaryPortsSupply
             Inlet
             Outlet
-            DoublePipe
-            Terminal
-            Primary
+            ' The manifold outlets a double pipe starts from.
+            DoublePipe = FlatManifold_SecondaryPorts
+            Terminal = HeatEmitter
+            Primary = 27
             Secondary
             FloorHeating
             normal

@@ -78,11 +78,13 @@ Public Class ProjectSnapshot
         Dim sep As String = New String("-"c, 50)
         ' Each section is a separator, title, separator, contents, then a blank line.
         Dim add_component = Sub(title As String, contents As String)
-                                sb.AppendLine(sep)
-                                sb.AppendLine(title)
-                                sb.AppendLine(sep)
-                                sb.AppendLine(contents)
-                                sb.AppendLine()
+                                ' vbCrLf, not AppendLine: the text's line breaks (and the two characters dropped below)
+                                ' are CR LF on every platform.
+                                sb.Append(sep & vbCrLf)
+                                sb.Append(title & vbCrLf)
+                                sb.Append(sep & vbCrLf)
+                                sb.Append(contents & vbCrLf)
+                                sb.Append(vbCrLf)
                             End Sub
         add_component("Element names", ElementNames)
         add_component("Pipe routes", PipeRoutesString)

@@ -501,7 +501,7 @@ Namespace Tools
 
             Dim c As New Combobox("PipingSystem", Combobox.ComboboxStyle.Dropdown, 170)
             c.ButtonGroup = "PipeModelGrp"
-            Dim ps As PipingSystem = PipingSystem
+            Dim ps As PipingSystem = If(PipingSystem, _PipeSettings?.DefaultRigidPipingSystem)
             For Each v As PipingSystem In GetAvailablePipingSystems()
                 ' GetAvailablePipingSystems already leaves drainage systems out, and risers get
                 ' only rigid systems.
@@ -513,6 +513,8 @@ Namespace Tools
             ' At least one non-drainage system must exist, and for risers at least one rigid
             ' system; otherwise Items(0) throws.
             If c.Value Is Nothing Then c.Value = c.Items(0).Value
+            ' The system shown is the one the tool draws with until another is picked.
+            If PipingSystem Is Nothing Then PipingSystem = CType(c.Value, PipingSystem)
 
             grp.AddTool(c)
 
