@@ -23,7 +23,7 @@ Public Module Abbreviations
     ''' Which floor is active after AddFloor, and where the new floor goes.
     ''' </summary>
     Public Enum SetActiveFloorOptions
-        ''' <summary>The new floor goes on top and the floor active before stays active.</summary>
+        ''' <summary>No option: the new floor goes on top and is active, as the ribbon button leaves it.</summary>
         None = 0
         ''' <summary>The new floor goes on top and becomes the active floor (what the ribbon button does).</summary>
         SetNewFloorAsActive = 1
@@ -167,7 +167,7 @@ Public Module Abbreviations
         Dim newFloor As Floor = bld.Floors.Except(before).Single
 
         Select Case options
-            Case SetActiveFloorOptions.None, SetActiveFloorOptions.ActiveFloorAbove, SetActiveFloorOptions.ActiveFloorBelow
+            Case SetActiveFloorOptions.ActiveFloorAbove, SetActiveFloorOptions.ActiveFloorBelow
                 SelectFloor(previous)
         End Select
         Return newFloor
