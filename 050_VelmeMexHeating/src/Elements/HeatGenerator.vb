@@ -837,6 +837,9 @@ Namespace Elements
             _PipeLinks.Clear()
             Dim pwp = New PipeLink(Me, ConnectionPortInletOnModel, InletAccessories, GetIncomingPipes.FirstOrDefault)
             Dim psp = New PipeLink(Me, ConnectionPortOutletOnModel, OutletAccessories, GetOutgoingPipes.FirstOrDefault)
+            ' The inlet takes the heating water return and the outlet gives the supply, whatever medium
+            ' the model names its ports with (Water/Gas, Water/Steam), so the two pair up.
+            pwp.PortOnElement.PipeFluid = PipeRunningFluid.HeatingWaterReturn : psp.PortOnElement.PipeFluid = PipeRunningFluid.HeatingWaterSupply
             ' The outlet link is paired with the inlet link only when CanBePairedWith allows it.
             If pwp.CanBePairedWith(psp) Then psp.Pair = pwp
             ' The inlet link goes in first, and GetPipeLink returns the first link whose port

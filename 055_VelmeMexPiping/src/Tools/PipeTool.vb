@@ -458,7 +458,7 @@ Namespace Tools
             p.Tools.Add(New Button("userEL_EditList", Strings("Tool_EditList")))
             group.AddTool(p)
 
-            Dim nud As New NumericUpDown("PipeElevation", "", 0, 0.1D, 100, -100, , , 3, "PipeGrp1")
+            Dim nud As New NumericUpDown("PipeElevation", "", If(_PipeType = PipeTypes.RiserColumn, RiserColumnDefaultElevation, 0D), 0.1D, 100, -100, , , 3, "PipeGrp1")
             nud.Tooltip = Strings("Tool_Elevation")
             nud.Visible = (_PipeType <> PipeTypes.RiserColumn)
             group.AddTool(nud)
