@@ -43,6 +43,18 @@ Namespace Products
             Return library
         End Function
 
+        ''' <summary>
+        ''' Opens the library of the given type from its folder; a missing file gives an empty library.
+        ''' </summary>
+        Public Shared Function GetLibrary(ByVal type As LibraryType, ByVal units As Units) As PipeAccessoriesLibrary
+            Dim library As New PipeAccessoriesLibrary(type, units)
+            library.Filename = IO.Path.Combine(library.LibraryFolder(type), Manager.Instance.GetLibraryFilename(LibraryCategory))
+            library.Tables.Clear()
+            If IO.File.Exists(library.Filename) Then ObjectLibrary.Open(library)
+            library.UpdateViewUnits()
+            Return library
+        End Function
+
         Public ReadOnly Property AssemblyLists As TList(Of PipeAccessoryAssemblyList)
             Get
                 Return _AssemblyLists

@@ -489,6 +489,13 @@ Namespace Products
             End Get
         End Property
 
+        ''' <summary>
+        ''' Runs after the model is read from a library: builds its modeler.
+        ''' </summary>
+        Public Overrides Sub Initialize()
+            UpdateInformationModeler()
+        End Sub
+
         Public Sub UpdateInformationModeler()
             ' This is the only place _InformationModeler is assigned, so Modeler returns Nothing
             ' until this has run at least once.
