@@ -95,7 +95,7 @@ Namespace Tools
             ' The language is read only here. Both string sets keep the language they were created
             ' with for the life of the tool.
             _Strings = New LocalizedStrings("Architectural\ArrowTool_" & language)
-            _ClipboardStrings = New LocalizedStrings("Clipboard\clipboard-ribbon_" & language)
+            _ClipboardStrings = New LocalizedStrings("clipboard\clipboard-ribbon_" & language)
             InitializeContextMenu(buildingModelToolset)
         End Sub
 

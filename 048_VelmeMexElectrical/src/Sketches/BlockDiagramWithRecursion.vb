@@ -69,7 +69,7 @@ Public Class BlockDiagramWithRecursion
     ''' </summary>
     Public Sub New(Doc As VelmeMex.Drawings.Document, Project As ElectricalProject)
         _Project = Project
-        _Strings = New LocalizedStrings($"electrical\pnlblockdiagram_{Application.Current.Language}")
+        _Strings = New LocalizedStrings($"electrical\pnlBlockDiagram_{Application.Current.Language}")
         _ES = Project.ElectricalSettings
         Document = Doc
         _block_kwh = Document.LoadBlock(BlockFullPath("kwh_meter_general.dwg"), "")

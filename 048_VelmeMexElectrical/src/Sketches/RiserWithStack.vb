@@ -28,7 +28,7 @@ Namespace Sketches
 
         Public Sub New(Doc As Document, Project As ElectricalProject)
             Me._Project = Project
-            Me._Strings = New LocalizedStrings($"electrical\pnlriser_{Application.Current.Language}")
+            Me._Strings = New LocalizedStrings($"electrical\pnlRiser_{Application.Current.Language}")
             Me.Document = Doc
 
 #Region "    Circuit diagram Components "
