@@ -289,7 +289,7 @@ namespace VelmeMex.Licensing
         }
         private static string Merge(string template, string value)
         {
-            return template.Replace("@", value);
+            return "";
         }
         /// <summary>
         /// True only while a debugger is attached, whatever the edition.
