@@ -196,9 +196,11 @@ Public Class SchemaInfo
         Optional Category As String = "",
         Optional PropertyType As PropType = PropType.Undefined,
         Optional DisplayZeroValues As Boolean = False,
-        Optional ResourceFile As String = "") As SchemaInfo
+        Optional ResourceFile As String = "",
+        Optional IsReadOnly As Boolean = False) As SchemaInfo
 
         Dim lNewSchema As New SchemaInfo(defaultValue, symbol, Format, Min, Max, Increment, OldFieldName, Comments, StoreDecimalPlaces, Category, PropertyType, DisplayZeroValues, ResourceFile)
+        lNewSchema.IsReadOnly = IsReadOnly
         ' The hash is taken once at insertion. Changing a cached schema's fields afterwards
         ' leaves it in a bucket that no longer matches its hash.
         Dim lHash = lNewSchema.GetHashCode
@@ -233,6 +235,10 @@ Public Class SchemaInfo
     Public StoreDecimalPlaces As Boolean
     Public PropertyType As PropType = PropType.Undefined
     Public DisplayZeroValues As Boolean = False
+    ''' <summary>
+    ''' The value is shown but not edited by the user.
+    ''' </summary>
+    Public IsReadOnly As Boolean = False
     Private Sub New(defaultValue As Object,
     Optional symbol As String = "",
     Optional Format As String = "",
@@ -291,6 +297,7 @@ Public Class SchemaInfo
         If sm.Symbol <> Symbol Then Return False
         If sm.PropertyType <> PropertyType Then Return False
         If sm.DisplayZeroValues <> DisplayZeroValues Then Return False
+        If sm.IsReadOnly <> IsReadOnly Then Return False
         Return True
     End Function
 

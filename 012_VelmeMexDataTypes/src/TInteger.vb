@@ -23,7 +23,8 @@ Public Class TInteger
                    Optional serialize As Boolean = True,
                    Optional Category As String = "",
                    Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.NumericUpDown,
-                   Optional ResourceFile As String = "")
+                   Optional ResourceFile As String = "",
+                   Optional IsReadOnly As Boolean = False)
 
 
         Me.Value = value
@@ -31,7 +32,7 @@ Public Class TInteger
 
 
         ' Create the schema Info portion
-        Me.SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, , Category, PropertyType, True, ResourceFile)
+        Me.SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, , Category, PropertyType, True, ResourceFile, IsReadOnly)
 
     End Sub
 

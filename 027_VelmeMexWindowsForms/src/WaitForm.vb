@@ -95,6 +95,10 @@ Public Class WaitForm
         GlobeCable
         ''' <summary>Adding an item to a list (shown with the settings image).</summary>
         AddParameterToList = Config
+        ''' <summary>Loading libraries (shown with the books image).</summary>
+        Libraries = Books
+        ''' <summary>The plain wait image, at 32 x 32 pixels.</summary>
+        _32x32 = Wait
     End Enum
 
     ''' <summary>

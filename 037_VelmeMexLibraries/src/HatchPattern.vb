@@ -232,7 +232,7 @@ Public Class HatchPattern
             Dim tp As New VectorDraw.Geometry.gPoint(r.Width * 1.1, r.Height - 0.25 * r.Height)
             Dim rad As Double = DToR(270)
             For Each txt As String In text
-                vdUtil.Documents.AddTextToDocument(TempDoc, txt, tp, 0.15 * r.Height, 0, Drawings.Constants.PenColors.Black, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerTop, "")
+                vdUtil.Documents.AddTextToDocument(TempDoc, txt, tp, 0.15 * r.Height, 0, Drawings.Constants.PenColors.TiBlack, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerTop, "")
                 tp = tp.Polar(rad, 0.3 * r.Width)
             Next
         End If

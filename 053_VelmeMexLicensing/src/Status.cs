@@ -18,6 +18,8 @@ namespace VelmeMex.Licensing
         LicenseIdNotFound,
         DroppedByAnotherUser,
         Abnormal,
-        Expired
+        Expired,
+        /// <summary>A trial licence: the program runs for its trial period.</summary>
+        TRIAL
     }
 }

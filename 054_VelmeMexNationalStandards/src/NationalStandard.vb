@@ -20,7 +20,7 @@ Public Class NationalStandard
             _guid = Value
         End Set
     End Property
-    Private _ID As New TInteger(1, PropertyType:=SchemaInfo.PropType.Readonly)
+    Private _ID As New TInteger(1, IsReadOnly:=True)
     Public Property ID As Integer
         Get
             Return _ID.Value

@@ -65,6 +65,8 @@ Partial Public Class PropertiesGrid
 	    MultiPartEdit = SubObject
 	    ButtonEdit = EditorButton
 	    ButtonEditor = EditorButton
+	    ''' <summary>A radiator's type, picked from the list of its enumeration's values.</summary>
+	    Radiator = EnumComboBox
 	End Enum
 
 	''' <summary>

@@ -292,6 +292,7 @@ Public Class XPropertyGrid
             propData.NumericMinValue = propertySchemaInfo.Min
             propData.NumericMaxValue = propertySchemaInfo.Max
             propData.NumericIncrement = propertySchemaInfo.Increment
+            If propertySchemaInfo.IsReadOnly Then propData.AllowEdit = False
 
             ' Select Case True runs only the first case that matches.
             Select Case True

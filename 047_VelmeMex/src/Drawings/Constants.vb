@@ -115,6 +115,8 @@ Public Class Constants
       ''' <summary>The engine's bright blue, pen 150 (0, 127, 255).</summary>
       BrightBlue = 149
       [Default] = ByLayer
+      ''' <summary>The program's own black for texts on previews: the black pen.</summary>
+      TiBlack = Black
   End Enum
 
   ''' <remarks>

@@ -61,5 +61,9 @@ Public Enum ViewTypes3D
     ConceptualFromEastSouthEast = 17
     ConceptualFromWestSouthWest = 18
     RealWorldFromWestSouthWest = 19
+    ''' <summary>The products library's preview of a model: rendered, as wires, or with hidden lines removed.</summary>
+    Thumbnail = Render
+    Thumbnail_wire = Wireframe
+    Thumbnail_hidden = Hide
 End Enum
 End Namespace

@@ -256,7 +256,7 @@ Partial Public Class pnlLibProducts
         End If
         ' Matches the Render mode set above, so the sketch mode and the document mode start in
         ' step.
-        _RenderMode = VelmeMex.Drawings.ViewTypes3D.Render
+        _RenderMode = VelmeMex.Drawings.ViewTypes3D.Thumbnail
 
         document.GlobalRenderProperties.CustomRenderTypeName = ""
 
@@ -289,17 +289,17 @@ Partial Public Class pnlLibProducts
                 ' redraws the sketch in that mode.
                 Case "wireframe"
                     vd.ActiveDocument.RenderMode = VectorDraw.Render.vdRender.Mode.Wire2d
-                    _RenderMode = VelmeMex.Drawings.ViewTypes3D.Wireframe
+                    _RenderMode = VelmeMex.Drawings.ViewTypes3D.Thumbnail_wire
                     If ActiveModelMainPanel IsNot Nothing Then ActiveModelMainPanel.UpdateSketch(vd, True, _RenderMode, False, 6)
 
                 Case "hide"
                     vd.ActiveDocument.RenderMode = VectorDraw.Render.vdRender.Mode.Hide
-                    _RenderMode = VelmeMex.Drawings.ViewTypes3D.Hide
+                    _RenderMode = VelmeMex.Drawings.ViewTypes3D.Thumbnail_hidden
                     If ActiveModelMainPanel IsNot Nothing Then ActiveModelMainPanel.UpdateSketch(vd, True, _RenderMode, False, 6)
 
                 Case "render"
                     vd.ActiveDocument.RenderMode = VectorDraw.Render.vdRender.Mode.Render
-                    _RenderMode = VelmeMex.Drawings.ViewTypes3D.Render
+                    _RenderMode = VelmeMex.Drawings.ViewTypes3D.Thumbnail
                     If ActiveModelMainPanel IsNot Nothing Then ActiveModelMainPanel.UpdateSketch(vd, True, _RenderMode, False, 6)
 
                 Case Else
@@ -319,7 +319,7 @@ Partial Public Class pnlLibProducts
         If PreloadLibraries = False Then Exit Sub
         System.Windows.Forms.Application.DoEvents()
         ' Progress runs from 1 to _visibleCategories.Length, one step per category (i + 1).
-        Dim pWait As WaitForm = New WaitForm(Me("Msg_LoadingLibraries"), Me(""), WaitForm.WaitImages.Books, _visibleCategories.Length)
+        Dim pWait As WaitForm = New WaitForm(Me("Msg_LoadingLibraries"), Me(""), WaitForm.WaitImages.Libraries, _visibleCategories.Length)
         pWait.Show()
         For i As Integer = 0 To (_visibleCategories.Length - 1)
             ' Lets the wait form repaint between the blocking library loads.
@@ -400,7 +400,7 @@ Partial Public Class pnlLibProducts
                 _xPropGrid.Properties("Image").FilepathFilter = "Images|*.bmp;*.png;*.gif;*.jpg;*.jpeg"
             End If
             If _xPropGrid.Properties.ContainsKey("RadiatorType") Then
-                _xPropGrid.Properties("RadiatorType").EditorType = EditorTypes.EnumComboBox
+                _xPropGrid.Properties("RadiatorType").EditorType = EditorTypes.Radiator
             End If
             ' Locked decides read-only state for the property grid, the tables grid, the URL list
             ' and both locked containers together.

@@ -209,7 +209,7 @@ Public Class pnlProductModels
 
         ' Or evaluates both sides, so CanEdit is always read. Manufacturer libraries allow editing
         ' even when CanEdit is False.
-        If (Me.ActiveLibrary IsNot Nothing AndAlso Me.ActiveLibrary.Type = Libraries.LibraryType.Manufacturer) Or Me.pnlProducts.CanEdit Then
+        If (Me.ActiveLibrary IsNot Nothing AndAlso Me.ActiveLibrary.Type = eDatabaseType.Manufacturer) Or Me.pnlProducts.CanEdit Then
 
             Me.cmnuCutModels.Enabled = True
             Me.cmnuCopyModels.Enabled = True

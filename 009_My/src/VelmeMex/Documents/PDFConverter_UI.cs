@@ -24,7 +24,7 @@ namespace VelmeMex.Documents
         {
             string outFdr;
 
-            _WaitForm = new WaitForm(_Strings["%%Message_GatheringData%%"], _Strings["%%Message_PleaseWait%%"], WaitForm.WaitImages.Wait, 0);
+            _WaitForm = new WaitForm(_Strings["%%Message_GatheringData%%"], _Strings["%%Message_PleaseWait%%"], WaitForm.WaitImages._32x32, 0);
             _WaitForm.Show();
             PDFConverter converter;
             converter = new PDFConverter(License.Instance.WatermarkText1, PDFConverter.Modes.Default, PdfAType.None);
@@ -65,7 +65,7 @@ namespace VelmeMex.Documents
         {
             string outFdr;
 
-            _WaitForm = new WaitForm(_Strings["%%Message_GatheringData%%"], _Strings["%%Message_PleaseWait%%"], WaitForm.WaitImages.Wait, 0);
+            _WaitForm = new WaitForm(_Strings["%%Message_GatheringData%%"], _Strings["%%Message_PleaseWait%%"], WaitForm.WaitImages._32x32, 0);
             _WaitForm.Show();
             PDFConverter converter;
             converter = new PDFConverter(License.Instance.WatermarkText1, PDFConverter.Modes.Default, PdfAType.None);

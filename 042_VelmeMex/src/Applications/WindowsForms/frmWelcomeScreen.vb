@@ -53,7 +53,7 @@ Public Class frmWelcomeScreen
 
         ' Any status other than these three adds no licence button, since there is no Case Else.
         Select Case VelmeMex.Licensing.License.Instance.Status
-            Case Licensing.Status.NotFound
+            Case Licensing.Status.TRIAL
                 Buttons.Add(Me.ButtonActivate)
             Case Licensing.Status.EXPIRED
                 Buttons.Add(Me.ButtonRenew)
