@@ -976,7 +976,7 @@ Public Class Treeview
     End Function
 
     Private Shared Function GetNodeTextualRepresentationI(node As TreeNode, Optional nameGetter As Func(Of TreeNode, String) = Nothing) As String
-        Dim result As String = GetIndentString(node) & If(nameGetter Is Nothing, node.Text, nameGetter(node)) & vbCrLf
+        Dim result As String = GetIndentString(node) & If(nameGetter Is Nothing, node.Text, nameGetter(node)) & Environment.NewLine
         For Each n As TreeNode In node.Nodes
             result += GetNodeTextualRepresentationI(n, nameGetter)
         Next

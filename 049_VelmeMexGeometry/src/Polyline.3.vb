@@ -323,10 +323,10 @@ Partial Public Class Polyline
     End Function
     Function IsSelfIntersecting(Optional ByRef selfIntersectionPoints As IEnumerable(Of Point) = Nothing) As Boolean
         'Get the intersection points between the polyline and itself
-        Dim combs = Me.LineSegments.ToDistinctCouples()
+        Dim combs = Combination(Of Line).GetAllPossible(Me.LineSegments.ToArray, 2)
         Dim intersectionPoints As List(Of Point) = ( _
                                                 combs _
-                                                .Select(Function(c) c.Item1.GetIntersection(c.Item2, True, Line.IntersectionType.NoExtend)) _
+                                                .Select(Function(c) c.Items.First.GetIntersection(c.Items.Last, True, Line.IntersectionType.NoExtend)) _
                                                 .Where(Function(p) p IsNot Nothing).ToList _
                                                 )
         'Check if any is not an end point of a line segment
