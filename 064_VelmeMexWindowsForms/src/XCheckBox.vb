@@ -44,7 +44,7 @@ Public Class XCheckBox
 #End Region
 #Region "IBoundable"
 
-    Public ReadOnly Property IsBound As Boolean
+    Public ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
         Get
             If _PropertyName <> "" And _ObjectName <> "" Then
                 Return True
@@ -53,7 +53,7 @@ Public Class XCheckBox
         End Get
     End Property
 
-    Public Property Datasource() As Object
+    Public Property Datasource() As Object Implements XControls.IBoundable.Datasource
         Get
             Return _DataObjects
         End Get
@@ -156,7 +156,7 @@ Public Class XCheckBox
 
 #Region "IEdits"
     Public Event ChangedData As XControls.IEdits.ChangedDataEventHandler Implements XControls.IEdits.ChangedData
-    Public ReadOnly Property ObjectName As String
+    Public ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
         Get
             Return _ObjectName
         End Get
@@ -170,7 +170,7 @@ Public Class XCheckBox
     Private Sub ShowToolTipAfterUpdate(act As Command, WhoFiredIt As XControls.UpdateValueTooltip) Implements XControls.IEdits.ShowToolTipAfterUpdate
         'No tooltips for XCheckBox 
     End Sub
-    Public Property ReadOnly_ As Boolean
+    Public Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get
             Return Not _CheckBox.Enabled
         End Get

@@ -69,7 +69,7 @@ Public Class XComboBox
         End Get
     End Property
 
-    Public Property Datasource As Object
+    Public Property Datasource As Object Implements XControls.IBoundable.Datasource
         Get
             Return _DataObjects
         End Get
@@ -307,13 +307,13 @@ Public Class XComboBox
         End Get
     End Property
 
-    ReadOnly Property ObjectName As String
+    ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
         Get
             Return _ObjectName
         End Get
     End Property
 
-    ReadOnly Property IsBound As Boolean
+    ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
         Get
             ' Both names are needed for binding.
             Return _PropertyName <> "" And _ObjectName <> ""
@@ -327,7 +327,7 @@ Public Class XComboBox
     ''' <summary>
     ''' Read-only is the inverse of Enabled.
     ''' </summary>
-    Property ReadOnly_ As Boolean
+    Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get    'Not enabled
             Return Not _ComboBox.Enabled
         End Get

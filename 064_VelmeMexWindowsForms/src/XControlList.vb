@@ -211,7 +211,7 @@ Public Class XControlList
         Set(value As Boolean)
             _ReadOnly = value
             For Each c As XControl In _Controls
-                If TypeOf c Is IEdits Then CObj(c).ReadOnly_ = value
+                If TypeOf c Is IEdits Then CType(c, IEdits).ReadOnly_ = value
             Next
 
         End Set
@@ -291,8 +291,8 @@ Public Class XControlList
                                                  Where(Function(c) _CurrentUnits.ContainsKey(c.UnitType)).ToList
             l.ForEach(Sub(c) c.UnitDescription = _CurrentUnits(c.UnitType))
         End If
-        Dim li As List(Of IBoundable) = _Controls.OfType(Of IBoundable).Where(Function(b) CObj(b).IsBound).ToList
-        li.ForEach(Sub(b) If CObj(b).ObjectName.ToLowerInvariant = objectName.ToLowerInvariant Then CObj(b).Datasource = dataObject)
+        Dim li As List(Of IBoundable) = _Controls.OfType(Of IBoundable).Where(Function(b) b.IsBound).ToList
+        li.ForEach(Sub(b) If b.ObjectName.ToLowerInvariant = objectName.ToLowerInvariant Then b.Datasource = dataObject)
         UpdateValidations()
     End Sub
     Private Sub UpdateValidations()
@@ -349,8 +349,8 @@ Public Class XControlList
                                                  Where(Function(c) _CurrentUnits.ContainsKey(c.UnitType)).ToList
             l.ForEach(Sub(c) c.UnitDescription = _CurrentUnits(c.UnitType))
         End If
-        Dim li As List(Of IBoundable) = _Controls.OfType(Of IBoundable).Where(Function(b) CObj(b).IsBound).ToList
-        li.ForEach(Sub(b) If CObj(b).ObjectName.ToLowerInvariant = row.Table.TableName.ToLowerInvariant Then CObj(b).Datasource = row)
+        Dim li As List(Of IBoundable) = _Controls.OfType(Of IBoundable).Where(Function(b) b.IsBound).ToList
+        li.ForEach(Sub(b) If b.ObjectName.ToLowerInvariant = row.Table.TableName.ToLowerInvariant Then b.Datasource = row)
     End Sub
 
     Public Function GetControl(c As Control) As XControl
@@ -404,14 +404,14 @@ Public Class XControlList
                 If _CurrentUnits.ContainsKey(c.UnitType) Then c.UnitDescription = _CurrentUnits(c.UnitType)
             Next
         End If
-        Dim li As List(Of IBoundable) = _Controls.OfType(Of IBoundable).Where(Function(b) CObj(b).IsBound).ToList
+        Dim li As List(Of IBoundable) = _Controls.OfType(Of IBoundable).Where(Function(b) b.IsBound).ToList
         For Each b As IBoundable In li
             ' An empty ObjectName updates every bound control. Otherwise names are compared
             ' case-insensitively.
             If ObjectName = "" Then
                 b.Update()
             Else
-                If CObj(b).ObjectName.ToLowerInvariant = ObjectName.ToLowerInvariant Then b.Update()
+                If b.ObjectName.ToLowerInvariant = ObjectName.ToLowerInvariant Then b.Update()
             End If
         Next
         UpdateValidations()

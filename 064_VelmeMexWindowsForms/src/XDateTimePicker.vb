@@ -40,7 +40,7 @@ Public Class XDateTimePicker
   ''' <summary>
   ''' contains the original object datasource including dependend objects downstream. In managed object tanks this is the current Tank object
   ''' </summary>
-  Public Property Datasource As Object
+  Public Property Datasource As Object Implements XControls.IBoundable.Datasource
     Get
       Return _DataObjects
     End Get
@@ -130,7 +130,7 @@ Public Class XDateTimePicker
   End Sub
 
 
-  Public ReadOnly Property ObjectName As String
+  Public ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
     Get
       Return _ObjectName
     End Get
@@ -142,7 +142,7 @@ Public Class XDateTimePicker
     End Get
   End Property
 
-  Public ReadOnly Property IsBound As Boolean
+  Public ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
     Get
       ' In VB Nothing equals "", so a missing object or property name counts as unbound.
       If _PropertyName <> "" And _ObjectName <> "" Then
@@ -153,7 +153,7 @@ Public Class XDateTimePicker
     End Get
   End Property
 
-  Property ReadOnly_() As Boolean
+  Property ReadOnly_() As Boolean Implements XControls.IEdits.ReadOnly_
     Get
       Return Not _DatePick.Enabled
     End Get

@@ -1310,7 +1310,7 @@ Partial Public Class XGrid
     ''' <summary>
     ''' Set datagrid to Disabled
     ''' </summary>
-    Public Property ReadOnly_ As Boolean
+    Public Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get
             Return Not _Grid.Enabled
         End Get

@@ -46,7 +46,7 @@ Public Class XLabel
   ''' <summary>
   ''' contains the original object datasource including dependend objects downstream. In managed object tanks this is the current Tank object
   ''' </summary>
-  Public Property Datasource As Object
+  Public Property Datasource As Object Implements XControls.IBoundable.Datasource
     Get
       Return _DataObjects
     End Get
@@ -149,7 +149,7 @@ Public Class XLabel
     End If
   End Sub
 
-  Public ReadOnly Property IsBound As Boolean
+  Public ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
     Get
       If _PropertyName <> "" And _ObjectName <> "" Then
         Return True
@@ -165,7 +165,7 @@ Public Class XLabel
     End Get
   End Property
 
-  Public ReadOnly Property ObjectName As String
+  Public ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
     Get
       Return _ObjectName
     End Get

@@ -53,13 +53,13 @@ Public Class XNumericUpDown
         End If
     End Sub
 
-    Public ReadOnly Property IsBound As Boolean
+    Public ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
         Get
             Return _PropertyName <> "" And _ObjectName <> ""
         End Get
     End Property
 
-    Public Overloads Property Datasource As Object
+    Public Overloads Property Datasource As Object Implements XControls.IBoundable.Datasource
         Get
             Return _DataObjects
         End Get
@@ -169,7 +169,7 @@ Public Class XNumericUpDown
         End Get
     End Property
 
-    Public ReadOnly Property ObjectName As String
+    Public ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
         Get
             Return _ObjectName
         End Get
@@ -280,7 +280,7 @@ Public Class XNumericUpDown
 
     End Sub
 
-    Public Property ReadOnly_ As Boolean
+    Public Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get
             Return _NumericUpDown.ReadOnly
         End Get

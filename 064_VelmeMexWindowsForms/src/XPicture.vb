@@ -25,7 +25,7 @@ Public Class XPicture
     End Sub
 
     Private _DataObjects As List(Of Object)
-    Public Overloads Property Datasource As Object
+    Public Overloads Property Datasource As Object Implements XControls.IBoundable.Datasource
         Get
             Return _DataObjects
         End Get
@@ -84,7 +84,7 @@ Public Class XPicture
         End If
     End Sub
 
-    Public ReadOnly Property ObjectName As String
+    Public ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
         Get
             Return _ObjectName
         End Get
@@ -96,7 +96,7 @@ Public Class XPicture
         End Get
     End Property
 
-    Public ReadOnly Property IsBound As Boolean
+    Public ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
         Get
             Return _PropertyName <> "" And _ObjectName <> ""
         End Get

@@ -596,7 +596,7 @@ Public Class XPropertyGrid
     ''' <summary>
     ''' Reads and writes the inverse of the grid's Editable.
     ''' </summary>
-    Public Property ReadOnly_() As Boolean
+    Public Property ReadOnly_() As Boolean Implements XControls.IEdits.ReadOnly_
         Get
             Return Not _PropertyGrid.Editable
         End Get

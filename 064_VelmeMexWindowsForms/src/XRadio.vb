@@ -52,7 +52,7 @@ Public Class XRadio
         End Get
     End Property
 
-    ReadOnly Property IsBound As Boolean
+    ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
         Get
             ' In Visual Basic a Nothing string compares equal to "", so a missing name counts as
             ' unbound.
@@ -64,7 +64,7 @@ Public Class XRadio
     End Property
 
     Private _SelfUpdate As Boolean
-    Property Datasource As Object
+    Property Datasource As Object Implements XControls.IBoundable.Datasource
         Get
             Return _DataObjects
         End Get
@@ -189,7 +189,7 @@ Public Class XRadio
         End Get
     End Property
 
-    ReadOnly Property ObjectName As String
+    ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
         Get
             Return _ObjectName
         End Get
@@ -197,7 +197,7 @@ Public Class XRadio
 
     Dim _PropertyName As String
     Dim _ObjectName As String
-    Property ReadOnly_ As Boolean
+    Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get
             ' Enabled is always set on all radios together, so the first one stands for the group.
             ' With no radios this gives False.

@@ -25,7 +25,7 @@ Public Class XTextBox
         If IsBound() Then AddHandler _TextBox.TextChanged, New EventHandler(AddressOf TextChangedHandler)
     End Sub
 
-    ReadOnly Property IsBound As Boolean
+    ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
         Get
             If _PropertyName <> "" And _ObjectName <> "" Then
                 Return True
@@ -35,7 +35,7 @@ Public Class XTextBox
     End Property
 
     Private _SelfUpdate As Boolean = False
-    Property Datasource As Object
+    Property Datasource As Object Implements XControls.IBoundable.Datasource
         Get
             Return _DataObjects
         End Get
@@ -120,7 +120,7 @@ Public Class XTextBox
             Return _PropertyName
         End Get
     End Property
-    ReadOnly Property ObjectName As String
+    ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
         Get
             Return _ObjectName
         End Get
@@ -130,7 +130,7 @@ Public Class XTextBox
 
     Dim _PropertyName As String
     Dim _ObjectName As String
-    Property ReadOnly_ As Boolean
+    Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get
             Return _TextBox.ReadOnly
         End Get

@@ -51,13 +51,13 @@ Public Class XTrackBar
         End If
     End Sub
 
-    Public ReadOnly Property IsBound As Boolean
+    Public ReadOnly Property IsBound As Boolean Implements XControls.IBoundable.IsBound
         Get
             Return (_PropertyName <> "" And _ObjectName <> "")
         End Get
     End Property
 
-    Public Property Datasource As Object
+    Public Property Datasource As Object Implements XControls.IBoundable.Datasource
         Get
             Return _DataObjects
         End Get
@@ -191,7 +191,7 @@ Public Class XTrackBar
         End Get
     End Property
 
-    Public ReadOnly Property ObjectName As String
+    Public ReadOnly Property ObjectName As String Implements XControls.IBoundable.ObjectName
         Get
             Return _ObjectName
         End Get
@@ -271,7 +271,7 @@ Public Class XTrackBar
         End If
     End Sub
 
-    Public Property ReadOnly_ As Boolean
+    Public Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get
             Return _TrackBar.Enabled
         End Get

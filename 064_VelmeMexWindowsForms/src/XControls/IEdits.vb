@@ -6,6 +6,9 @@ Namespace XControls
 
         Sub ShowToolTipAfterUpdate(ByVal cmd As Undo.Command, ByVal WhoFiredIt As UpdateValueTooltip)
 
+        ''' <summary>True when the user may not change the value.</summary>
+        Property ReadOnly_ As Boolean
+
     End Interface
 
     Public Enum UpdateValueTooltip
