@@ -4,9 +4,21 @@ Imports VelmeMex.DataTypes
 ''' Libraries whose values depend on a unit system.
 ''' </summary>
 Public Interface ILibraryWithUnits
+    Inherits IConvertibleUnit, IViewUnitSynchedObject
     Property Units As Units
-    Sub UpdateViewUnits()
 
+End Interface
+
+''' <summary>
+''' Objects whose values can be converted to another unit.
+''' </summary>
+Public Interface IConvertibleUnit
     Sub ConvertUnit(ToUnit As Integer)
+End Interface
 
+''' <summary>
+''' Objects whose view units follow the units the user chose.
+''' </summary>
+Public Interface IViewUnitSynchedObject
+    Sub UpdateViewUnits()
 End Interface

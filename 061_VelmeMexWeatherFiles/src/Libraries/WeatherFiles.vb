@@ -68,11 +68,11 @@ Namespace Libraries
         ''' <summary>
         ''' The unit is changed first, so the refresh shows the new unit.
         ''' </summary>
-        Public Sub ConvertUnit(ByVal ToUnit As Integer) Implements ILibraryWithUnits.ConvertUnit
+        Public Sub ConvertUnit(ByVal ToUnit As Integer) Implements IConvertibleUnit.ConvertUnit
             Me.Units.setUnit(ToUnit, False)
             Me.Units.UpdateObjectViewUnits(Me)
         End Sub
-        Public Sub UpdateViewUnits() Implements ILibraryWithUnits.UpdateViewUnits
+        Public Sub UpdateViewUnits() Implements IViewUnitSynchedObject.UpdateViewUnits
             Me.Units.UpdateObjectViewUnits(Me)
         End Sub
 #End Region
