@@ -176,6 +176,12 @@ Public Class BufferTankModel : Inherits VelmeMex.Products.Model
             _Port1 = value
         End Set
     End Property
+    ''' <summary>
+    ''' The port through which the heating water comes in: the first source's inlet.
+    ''' </summary>
+    Public Function HeatingPort() As ConnectionPort
+        Return ConnectionPortSource1_a1_Inlet
+    End Function
     Overloads ReadOnly Property [ConnectionPortSource1_a1_Inlet](Optional PairPort As ConnectionPort = Nothing) As ConnectionPort
         Get
             ' Tank size is divided by 1000 before it reaches the port geometry, e.g. the default

@@ -407,6 +407,13 @@ Public Class DHWBoilerModel
     End Function
 
     ''' <summary>
+    ''' The port through which the heating water comes into the cylinder's coil: the solar inlet.
+    ''' </summary>
+    Public Function HeatingPort() As ConnectionPort
+        Return ConnectionPortSolarInlet
+    End Function
+
+    ''' <summary>
     ''' Always built on Port1, whatever the boiler type. Without a pair argument it builds the
     ''' outlet and passes itself in, so the outlet does not recurse back and the two ports end
     ''' up referencing each other. Every call creates new port objects.

@@ -427,6 +427,12 @@ Public Class GasBoilerModel
         End Set
     End Property
     Private _WaterInlet As VelmeMex.Piping.Products.ModelConnection = New ModelConnection(ModelConnection.Sides.Left, 323, 125, 20, 8, ModelConnection.PipeDNViewUnits.Inches, ModelConnection.TypeOfThread.Male)
+    ''' <summary>
+    ''' The port through which the heating water comes in: the heating water inlet.
+    ''' </summary>
+    Public Function HeatingPort() As VelmeMex.Piping.Products.ConnectionPort
+        Return ConnectionPortHeatingWaterInlet
+    End Function
     Public ReadOnly Property ConnectionPortHeatingWaterInlet(Optional PairPort As ConnectionPort = Nothing) As VelmeMex.Piping.Products.ConnectionPort
         Get
             ' Each read builds new ConnectionPort objects, so two reads never return the same

@@ -40,7 +40,7 @@ Public Class Util
 
                     Case Else
                         'heating Ports
-                        .ConnectionPortHeatingWaterInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                        .HeatingPort().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                         .ConnectionPortHeatingWaterOutlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 End Select
 
@@ -61,7 +61,7 @@ Public Class Util
                 End Select
 
                 'heating Ports
-                .ConnectionPortSolarInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                .HeatingPort().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 .ConnectionPortSolarOutlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 .ConnectionPortBoilerInlet.GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
@@ -74,7 +74,7 @@ Public Class Util
                 .GetModel3DFigures(doc.vdDoc, .BufferTankTable.TankOutsideColor, 801, RenderMode, 18, False).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 'heating Ports
-                .ConnectionPortSource1_a1_Inlet().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
+                .HeatingPort().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
 
                 .ConnectionPortSource1_a2_Outlet().GetArrow3DFigures(doc.vdDoc, 801, 18).ForEach(Sub(v) vd.ActiveDocument.Model.Entities.Add(v))
                 ' Each optional port pair is drawn only when the tank table enables it. Both ports
