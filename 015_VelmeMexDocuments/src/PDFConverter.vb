@@ -704,9 +704,10 @@ Public Class PDFConverter
 
     End Function
 
-    Private Function ToIHorAlignment(alignment As Style.HorizontalAlignments) As iText.Layout.Properties.HorizontalAlignment
+    Private Function ToIHorAlignment(alignment As Style.HorizontalAlignments) As iText.Layout.Properties.HorizontalAlignment?
         ' Justified and Undefined have no block equivalent here, so they centre the block.
-        ' Text alignment keeps JUSTIFIED.
+        ' Text alignment keeps JUSTIFIED. DoNotSet sets no alignment, as in the RTF converter.
+        If alignment = Style.HorizontalAlignments.DoNotSet Then Return Nothing
         Dim d As New Dictionary(Of Style.HorizontalAlignments, iText.Layout.Properties.HorizontalAlignment) From {
             {Style.HorizontalAlignments.Center, iText.Layout.Properties.HorizontalAlignment.CENTER},
             {Style.HorizontalAlignments.Left, iText.Layout.Properties.HorizontalAlignment.LEFT},
@@ -726,7 +727,8 @@ Public Class PDFConverter
         Return d(alignment)
     End Function
 
-    Private Function ToITextAlignment(alignment As Style.HorizontalAlignments) As iText.Layout.Properties.TextAlignment
+    Private Function ToITextAlignment(alignment As Style.HorizontalAlignments) As iText.Layout.Properties.TextAlignment?
+        If alignment = Style.HorizontalAlignments.DoNotSet Then Return Nothing
         Dim d As New Dictionary(Of Style.HorizontalAlignments, iText.Layout.Properties.TextAlignment) From {
             {Style.HorizontalAlignments.Center, iText.Layout.Properties.TextAlignment.CENTER},
             {Style.HorizontalAlignments.Left, iText.Layout.Properties.TextAlignment.LEFT},

@@ -52,9 +52,9 @@ Public Class OpenGLConverter
         Dim colorValues = GetColorValues(faces)
 
         'Write to file
-        Dim path = file.ToLowerInvariant().Replace(".vds", ".ogl").Replace("vectordrawings", "geometry")
-        ' The path above is lowercased as a whole and every match is replaced, so
-        ' C:\Data\VectorDrawings\a.vds becomes c:\data\geometry\a.ogl.
+        Dim path = IO.Path.ChangeExtension(Text.RegularExpressions.Regex.Replace(file, "vectordrawings", "geometry", Text.RegularExpressions.RegexOptions.IgnoreCase), ".ogl")
+        ' The folder name is matched in any case and the rest keeps its case, so
+        ' C:\Data\VectorDrawings\a.vds becomes C:\Data\geometry\a.ogl.
         Dim geometry = New GeometryFile(faceCoords.ToArray(), indices.ToArray(), colorValues.ToArray())
         geometry.Save(path)
 

@@ -7,14 +7,15 @@ Namespace Tests
     Public Class OpenGLConverterTests
         ''' <summary>
         ''' A drawing holding one polyface of two quads becomes a geometry file with the quads'
-        ''' eight corners, their edge indices and a white colour for each corner.
+        ''' eight corners, their edge indices and a white colour for each corner, written beside
+        ''' the drawing's folder with the path's case kept.
         ''' </summary>
         <TestMethod>
         Public Sub ConvertWritesPolyfaceFaces()
-            Dim root = IO.Path.Combine(IO.Path.GetTempPath().ToLowerInvariant(), "ogltest" & Guid.NewGuid().ToString("N"))
-            Dim drawingFolder = IO.Path.Combine(root, "vectordrawings")
+            Dim root = IO.Path.Combine(IO.Path.GetTempPath(), "OglTest" & Guid.NewGuid().ToString("N"))
+            Dim drawingFolder = IO.Path.Combine(root, "VectorDrawings")
             IO.Directory.CreateDirectory(drawingFolder)
-            Dim drawing = IO.Path.Combine(drawingFolder, "box.vds")
+            Dim drawing = IO.Path.Combine(drawingFolder, "Box.vds")
 
             Dim vd As New vdControls.vdFramedControl()
             Dim doc = vd.BaseControl.ActiveDocument
@@ -31,7 +32,7 @@ Namespace Tests
             Dim converter As New OpenGLConverter(vd)
             converter.Convert(drawing)
 
-            Dim text = IO.File.ReadAllText(IO.Path.Combine(root, "geometry", "box.ogl"))
+            Dim text = IO.File.ReadAllText(IO.Path.Combine(root, "geometry", "Box.ogl"))
             Assert.AreEqual("{""FaceCoords"":[0,0,0,1,0,0,1,1,0,0,1,0,0,0,0,1,0,0,1,0,1,0,0,1]," &
                             """Indices"":[0,1,1,2,2,3,3,0,4,5,5,6,6,7,7,4]," &
                             """Colors"":[1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1]}", text)

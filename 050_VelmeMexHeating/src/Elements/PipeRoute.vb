@@ -324,6 +324,17 @@ Namespace Elements
                         If ToElement IsNot Nothing Then
                             If TypeOf ToElement Is HeatEmitter Then
                                 Dim LRD1 = TryCast(ToElement, HeatEmitter)
+                                ' A branch that ends at a radiator carries the radiator's load at the
+                                ' route's temperature drop, as a warm-water route does for its radiators.
+                                Dim LRad = TryCast(ToElement, Radiator)
+                                If LRad IsNot Nothing AndAlso LRad.GwMode = Radiator.Radiator_GwMode.Calculated Then
+                                    LRad.SizeModel()
+                                    LG = Piping.Calculations.Hydraulics.FindWaterFlowRate(LRad.Qmin, Lsigma)
+                                    LRad.thita_V = HeatingProject.HeatingSettings.Thita_V_RAD
+                                    LRad.thita_R = LRad.thita_V - Lsigma
+                                    LRad.G = Units.UnitConverter.Convert(LG, VelmeMex.Units.ViewUnit.CircuitWaterFlowRate, Me.Project.Units.Unit_CircuitWaterFlowRate)
+                                    LRad.SizeModel()
+                                End If
                                 _G.Value = Units.UnitConverter.ChangeCircuitWaterFlowRateToWaterFlowRate(LRD1.G, Project.Units.Unit_CircuitWaterFlowRate, Project.Units.Unit_WaterFlowRate)
                             ElseIf TypeOf ToElement Is Piping.Elements.Manifold Then
                                 Dim LTap = TryCast(ToElement, Piping.Elements.Manifold)

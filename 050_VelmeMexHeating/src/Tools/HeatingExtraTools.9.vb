@@ -384,7 +384,7 @@ Namespace Tools
                 Dim t As Architectural.Tools.ITool = New ManifoldTool(_VDControl.BaseControl,
                                                                      _project,
                                                                      StatusLabel,
-                                                                     Piping.Tools.ManifoldTool.Type.ApartmentManifold, GetFlatManager)
+                                                                     Piping.Tools.ManifoldTool.Type.DistributionManifold, GetFlatManager)
                 Return t
             End Get
         End Property
@@ -394,7 +394,7 @@ Namespace Tools
                 Dim t As Architectural.Tools.ITool = New ManifoldTool(_VDControl.BaseControl,
                                                                      _project,
                                                                      StatusLabel,
-                                                                     Piping.Tools.ManifoldTool.Type.ApartmentManifold, GetFlatManager)
+                                                                     Piping.Tools.ManifoldTool.Type.ManifoldTP, GetFlatManager)
                 Return t
             End Get
         End Property
@@ -404,7 +404,7 @@ Namespace Tools
                 Dim t As Architectural.Tools.ITool = New ManifoldTool(_VDControl.BaseControl,
                                                                      _project,
                                                                      StatusLabel,
-                                                                     Piping.Tools.ManifoldTool.Type.ApartmentManifold, GetFlatManager)
+                                                                     Piping.Tools.ManifoldTool.Type.ManifoldTPM_3WayMixing, GetFlatManager)
                 Return t
             End Get
         End Property

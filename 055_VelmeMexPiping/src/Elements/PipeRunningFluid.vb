@@ -38,7 +38,6 @@ Public Enum PipeRunningFluid
    H_IN = 119
    H_OUT = 120
    OutDoor_Air = 121
-   PressuredHotWater = 122
    Receiving = 123
    RefrigerantGas = 124
    RefrigerantLiquid = 125
@@ -65,5 +64,8 @@ Public Enum PipeRunningFluid
    Supply = HeatingWaterSupply
    [Return] = HeatingWaterReturn
    Warm = HeatingWaterSupply
+   ' The riser diagram names the heating network's water PressuredHotWater; the hydronic tree
+   ' and the ports name it Heating.
+   PressuredHotWater = Heating
 End Enum
 End Namespace

@@ -64,12 +64,17 @@ Public MustInherit Class ManifoldTool
         BoilerRoomManifold = 1
         CustomMadeManifold = 3
         SanitaryManifold = 5
+        ''' <summary>The kinds the heating tools name (distribution, with 2-way thermal valve, with 3-way
+        ''' mixing valve): they take their model from the custom-made table, as any other type.</summary>
+        DistributionManifold = 2
+        ManifoldTP = 4
+        ManifoldTPM_3WayMixing = 6
     End Enum
 
     Private Property ManifoldType As Type
 
     ''' <summary>
-    ''' The enum values have gaps (0, 1, 3, 5). An unlisted value gives an empty name.
+    ''' A type this does not list gives an empty name.
     ''' </summary>
     Public ReadOnly Property Name As String Implements ITool.Name
         Get
@@ -882,6 +887,9 @@ Public MustInherit Class ManifoldTool
                 {Type.ApartmentManifold, _Project.DefaultValues.FFL_PRMAN},
                 {Type.BoilerRoomManifold, _Project.DefaultValues.FFL_BRMAN},
                 {Type.CustomMadeManifold, _Project.DefaultValues.FFL_BRMAN},
+                {Type.DistributionManifold, _Project.DefaultValues.FFL_BRMAN},
+                {Type.ManifoldTP, _Project.DefaultValues.FFL_BRMAN},
+                {Type.ManifoldTPM_3WayMixing, _Project.DefaultValues.FFL_BRMAN},
                 {Type.SanitaryManifold, 0.6}}
 
         Dim newMan As New Manifold(manName, currentPoint, NKImportant, CDbl(angleInDegrees), ElevationImportant(ManifoldType) + elevationAddon, MyManifoldModel, _Building.ActiveFloor, _Building.ActiveFlat, _Project)

@@ -56,8 +56,8 @@ namespace iText.Layout.Element
         public T SetOpacity(float opacity) { P.Opacity = opacity; return Self; }
         public T SetTextRise(float textRise) { P.TextRise = textRise; return Self; }
         public T SetBackgroundColor(Color backgroundColor) { P.BackgroundColor = backgroundColor; return Self; }
-        public T SetTextAlignment(TextAlignment alignment) { P.TextAlignment = alignment; return Self; }
-        public T SetHorizontalAlignment(HorizontalAlignment alignment) { P.HorizontalAlignment = alignment; return Self; }
+        public T SetTextAlignment(TextAlignment? alignment) { P.TextAlignment = alignment; return Self; }
+        public T SetHorizontalAlignment(HorizontalAlignment? alignment) { P.HorizontalAlignment = alignment; return Self; }
         public T SetKeepTogether(bool keepTogether) { P.KeepTogether = keepTogether; return Self; }
     }
 

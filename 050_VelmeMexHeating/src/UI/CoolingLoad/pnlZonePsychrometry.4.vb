@@ -40,7 +40,7 @@ Partial Public Class pnlZonePsychrometry
     ''' </summary>
     Public Sub SetFlat(flat As VelmeMex.Heating.Elements.Flat)
         activeFlat = flat
-        If flat IsNot Nothing Then _xControls.SetDatasource(flat.PsychrometryData, "PsychrometryData")
+        If flat IsNot Nothing Then _xControls.SetDatasource(flat.PsychrometryData, "psychdata")
         _xControls.Update("")
         RefreshPsychrometry()
     End Sub
