@@ -93,5 +93,42 @@ Namespace Tests
         Assert.IsInstanceOfType(elements(2), GetType(PageBreak))
     End Sub
 
+    ''' <summary>
+    ''' On an odd continuation page the default template's header (a table as wide as the whole
+    ''' page, title right-aligned) is fitted to the width between the margins.
+    ''' </summary>
+    <TestMethod()> Public Sub ContinuationPageHeaderStaysInsideTheMargins()
+        Dim doc As New Document("Test report", Template.Default_("ProjectTitle", "Rooms"))
+        For i = 1 To 80
+            doc.Add(New Paragraph($"Body{i}", doc.PlainStyle))
+        Next
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        Dim converter As New PDFConverter("")
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+        Using pdf = PdfDocument.Open(file)
+            Dim page = pdf.GetPage(3)
+            Dim title = page.GetWords().First(Function(w) w.Text = "ProjectTitle")
+            Assert.IsTrue(title.BoundingBox.Right <= page.Width - PDFConverter.cmToPoints(doc.ActiveSection.MarginRight) + 1, title.BoundingBox.ToString())
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
+    ''' <summary>A paragraph that sets no alignment (DoNotSet, as the room sheets give) is written to the PDF.</summary>
+    <TestMethod()> Public Sub ParagraphWithoutAlignmentIsWritten()
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Add(New Paragraph("Room sheet", doc.PlainStyle, Style.HorizontalAlignments.DoNotSet))
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        Dim converter As New PDFConverter("")
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+        Using pdf = PdfDocument.Open(file)
+            StringAssert.Contains(String.Join(" ", pdf.GetPage(1).GetWords().Select(Function(w) w.Text)), "Room sheet")
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
 End Class
 End Namespace

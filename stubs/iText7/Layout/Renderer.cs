@@ -552,6 +552,10 @@ namespace iText.Layout.Rendering
         public TableBox(Table table, TextStyle style, double availWidth)
         {
             var cols = table.ColumnWidths.Select(w => (double)w).ToArray();
+            // The point widths are preferred widths of an auto-layout table: wider than the area in
+            // all, the columns shrink in proportion to fit it, as iText lays them out.
+            double sum = cols.Sum();
+            if (availWidth > 0 && availWidth < double.MaxValue / 8 && sum > availWidth) cols = cols.Select(w => w * availWidth / sum).ToArray();
             int n = cols.Length;
             MarginTop = table.P.MarginTop;
             MarginBottom = table.P.MarginBottom;
