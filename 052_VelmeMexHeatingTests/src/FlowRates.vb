@@ -78,5 +78,37 @@ Public Class FlowRates
 
     End Sub
 
+    ''' <summary>
+    ''' A double pipe drawn from a manifold's free ports to a radiator carries the radiator's load:
+    ''' the radiator gets the flow of its room's load and its route the same flow.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub DoublePipeToRadiatorCarriesItsLoad()
+        Dim r1 = RadiatorOnManifold()
+        Dim route = prjh.PipeRoutes.Single(Function(r) r.ToElement Is r1)
+        Assert.IsTrue(r1.G > 0)
+        Assert.AreEqual(Units.UnitConverter.ChangeCircuitWaterFlowRateToWaterFlowRate(r1.G, prjh.Units.Unit_CircuitWaterFlowRate, prjh.Units.Unit_WaterFlowRate), route.G, 0.000001)
+    End Sub
+
+    ''' <summary>
+    ''' A manifold and a radiator in a room of 1500 W (entered by hand, as the room panel allows),
+    ''' joined by a double pipe drawn from the manifold's free ports to the radiator.
+    ''' </summary>
+    Private Function RadiatorOnManifold() As Elements.Radiator
+        Abbreviations.TestInitialize()
+        prjh.PipeRoutes.Clear()
+        Dim block = AddManifold(Nothing)
+        Dim atPoint = block.GetFirstUnconnectedSecondaryPortsPairedPoint
+        Dim room = prjh.GetRoom(AddRoom(atPoint.PolarUp(1).PolarRight(1), 5, 5, "Room1"))
+        room.QNMode = CentralHeating.RoomCalculationMode.Manually
+        room.QN = 1500
+        Dim r1 = AddRadiator(atPoint.PolarUp(2).PolarRight(3))
+        Dim target = r1.GetUnconnectedDoublePipeConnectionPoint
+        ClickDoublePipeTool()
+        Click(atPoint, Keys.None)
+        Click(atPoint.X, target.Y)
+        Click(target, Keys.None)
+        Return r1
+    End Function
 
 End Class
