@@ -17,9 +17,10 @@ Public Class Category
 
     ''' <summary>
     ''' Not written with the category (its name has no leading "_"): the tree gives it back when
-    ''' the parent's SubCategories are filled.
+    ''' the parent's SubCategories are filled. A reference, as MaterialsCategory keeps its parent,
+    ''' so that walks over the fields (Units.UpdateObjectViewUnits) do not climb back up the tree.
     ''' </summary>
-    Private parentCategory As Category
+    Private ReadOnly parentCategory As New ObjectReference
 
     Public Sub New()
         AddHandler _SubCategories.AddedItem, AddressOf SubCategories_AddedItem
@@ -90,10 +91,10 @@ Public Class Category
     ''' </summary>
     Public Property Parent As Category
         Get
-            Return parentCategory
+            Return CType(parentCategory.Obj, Category)
         End Get
         Set(value As Category)
-            parentCategory = value
+            parentCategory.Obj = value
         End Set
     End Property
 
