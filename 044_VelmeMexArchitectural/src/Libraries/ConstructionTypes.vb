@@ -89,14 +89,15 @@ Namespace Libraries
             End If
 
             ' A library whose type value is 9999 with no file yet is seeded with a "User"
-            ' category. It holds copies of the subcategories of category 1 of the local library,
-            ' so edits never touch the local library's objects.
+            ' category. It holds copies of the subcategories of category 1 of the shipped library
+            ' (LibraryType.Local is the user's own, this very file: it would seed itself without
+            ' end), so edits never touch the shipped library's objects.
             If Not System.IO.File.Exists(Filename) AndAlso CType(type, Int32) = 9999 Then
                 Dim cat = New Category With {.ID = 9999, .Name = "User"}
                 cat.Name_English = cat.Name
                 Categories.Add(cat)
 
-                Dim local_lib = New ConstructionTypes(LibraryType.Local, units)
+                Dim local_lib = New ConstructionTypes(LibraryType.VelmeMex, units)
                 Dim local_cat = local_lib.Categories.GetItem(Function(c) c.ID = 1)
                 If local_cat IsNot Nothing Then
                     For Each c In local_cat.SubCategories

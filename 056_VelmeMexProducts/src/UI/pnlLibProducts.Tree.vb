@@ -84,6 +84,10 @@ Namespace UI
                         mNode.Tag = m
                         FillNode(mNode)
                     Next
+                    ' Tables of no manufacturer hang below the library itself.
+                    For Each t As ModelTable In [lib].Tables
+                        If t.Manufacturer Is Nothing Then AddTableNode(node, t)
+                    Next
 
                 Case TypeOf node.Tag Is Manufacturer
                     Dim m As Manufacturer = CType(node.Tag, Manufacturer)

@@ -33,10 +33,11 @@ Namespace Libraries
             filename = Path.Combine(LibraryFolder(Me.type), "weather_files.lib")
             ' Units must be set before UpdateViewUnits below, which works through Me.Units.
             _units.Obj = units
-            ' All statements after the second Then belong to the inner If. Only a read-only system
-            ' library whose file is missing gets saved, and its lists are then emptied before
+            ' All statements after the second Then belong to the inner If. A system library or the
+            ' user's own library whose file is missing is saved empty (the user's is first asked
+            ' for when the weather-files tab opens), and its lists are then emptied before
             ' Open(Me) fills them.
-            If Not File.Exists(Me.filename) Then If type = LibraryType.SystemLibrary_ReadOnly Then Me.Save() : _Regions.Clear() : _Countries.Clear() : _SHGFs.Clear()
+            If Not File.Exists(Me.filename) Then If type = LibraryType.SystemLibrary_ReadOnly OrElse type = LibraryType.User Then Me.Save() : _Regions.Clear() : _Countries.Clear() : _SHGFs.Clear()
             Open(Me)
             ' This runs after Open so the objects just loaded get the current view units.
             UpdateViewUnits()
