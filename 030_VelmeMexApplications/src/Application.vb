@@ -186,7 +186,7 @@ Partial Public MustInherit Class Application
     End Property
 
     Function GetFile(subPath As String) As String
-        Return System.IO.Path.Combine(ExecutingFolder, subPath)
+        Return Folders.StartupPath(subPath)
     End Function
 
     Public Overridable Function Action(act As String, argument As Object) As Object
