@@ -186,6 +186,7 @@ Partial Public MustInherit Class Application
     End Property
 
     Function GetFile(subPath As String) As String
+        If System.IO.Path.IsPathRooted(subPath) Then Return subPath
         Return Folders.StartupPath(subPath)
     End Function
 
