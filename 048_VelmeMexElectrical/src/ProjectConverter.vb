@@ -111,11 +111,11 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
             .Comments = row("COMMENT").ToString
         }
 
-        Dim fileName As String = exportFolder & "\" & RemoveBadCharactersFromFileName(project.Code) & "_" & RemoveBadCharactersFromFileName(project.Description) & _FileExt
+        Dim fileName As String = System.IO.Path.Combine(exportFolder, RemoveBadCharactersFromFileName(project.Code) & "_" & RemoveBadCharactersFromFileName(project.Description) & _FileExt)
 
         ' On a name clash the same name gets a timestamp with underscores. Its parts are not
         ' zero-padded, and it still contains spaces.
-        If System.IO.File.Exists(fileName) Then fileName = exportFolder & "\" & RemoveBadCharactersFromFileName(project.Code) & "_" & RemoveBadCharactersFromFileName(project.Description) & "_" & TimeStamp(True) & _FileExt
+        If System.IO.File.Exists(fileName) Then fileName = System.IO.Path.Combine(exportFolder, RemoveBadCharactersFromFileName(project.Code) & "_" & RemoveBadCharactersFromFileName(project.Description) & "_" & TimeStamp(True) & _FileExt)
 
         Dim resSave As Projects.Project.SaveProjectResult
 
