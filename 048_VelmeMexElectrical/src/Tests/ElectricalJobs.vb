@@ -42,6 +42,18 @@ Namespace Tests
             Assert.AreEqual(boards(0).ShortName, opened.PPCNode.GetSubPinakesRecursive()(0).ShortName)
         End Sub
 
+        <TestMethod()> Public Sub MediumVoltageBoardTakesItsIncomerSwitchgear()
+            ' As the ribbon's "MV board" builds it: the incomer takes a switch-disconnector and a
+            ' voltage-presence indicator from the shared switchgear library, each with a rating.
+            Dim project As New ElectricalProject("Job MV", ElectricalStandard.HD384, "")
+            Dim board As New Pinakas(project.ElectricalSettings, "Incomer", Nothing, "MV1", NodeTypeID.MediumVoltage)
+            Dim materials = board.IncomerCircuit.Materials
+            Assert.AreEqual(2, materials.Count)
+            Assert.AreEqual(Material.ApplicationsField.Switching, materials(0).LibMaterial.ApplicationField)
+            Assert.AreEqual(Material.ApplicationsField.VoltagePresenceIndication, materials(1).LibMaterial.ApplicationField)
+            Assert.IsNotNull(materials(1).LibMaterialDetails)
+        End Sub
+
         <TestMethod()> Public Sub CircuitCableSizedWithVoltageDropIEC60364()
             Dim project As New ElectricalProject("Job E25", ElectricalStandard.IEC60364, "")
             Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
