@@ -186,7 +186,8 @@ Partial Public MustInherit Class Application
     End Property
 
     Function GetFile(subPath As String) As String
-        Return System.IO.Path.Combine(ExecutingFolder, subPath)
+        If System.IO.Path.IsPathRooted(subPath) Then Return subPath
+        Return Folders.StartupPath(subPath)
     End Function
 
     Public Overridable Function Action(act As String, argument As Object) As Object
