@@ -5,7 +5,9 @@ Imports System.Runtime.CompilerServices
 ''' Copies objects through their fields. GetCopy makes a deep copy that owns its own lists, arrays
 ''' and nested objects, so editing the copy never changes the original. Every ISerializable in the
 ''' copy gets a new guid, because the copy is a new object (a pasted element, a library item taken
-''' into a project) and must not clash with the original's guid.
+''' into a project) and must not clash with the original's guid. An ObjectReference is a link, not
+''' a part (the serializer writes only the guid of its object): its copy points at the copy of the
+''' object when that is copied too, else at the object itself.
 ''' </summary>
 Public Module CopyUtil
 
@@ -20,7 +22,9 @@ Public Module CopyUtil
     Public Function GetCopy(Of T)(obj As T) As T
         If obj Is Nothing Then Return Nothing
         Dim copies As New Dictionary(Of Object, Object)(ReferenceEqualityComparer.Instance)
-        Return DirectCast(CopyValue(obj, copies), T)
+        Dim result = DirectCast(CopyValue(obj, copies), T)
+        LinkReferences(copies)
+        Return result
     End Function
 
     ''' <summary>
@@ -34,6 +38,7 @@ Public Module CopyUtil
         For Each item In list
             result.Add(DirectCast(CopyValue(item, copies), T))
         Next
+        LinkReferences(copies)
         Return result
     End Function
 
@@ -74,6 +79,13 @@ Public Module CopyUtil
         If Not type.IsValueType Then
             Dim existing As Object = Nothing
             If copies.TryGetValue(value, existing) Then Return existing
+        End If
+
+        If TypeOf value Is DataTypes.ObjectReference Then
+            ' Linked by LinkReferences once the whole graph is copied.
+            Dim link As New DataTypes.ObjectReference
+            copies(value) = link
+            Return link
         End If
 
         If type.IsArray Then
@@ -133,6 +145,19 @@ Public Module CopyUtil
         If TypeOf copy Is DataTypes.ISerializable Then DirectCast(copy, DataTypes.ISerializable).guid = Guid.NewGuid
         Return copy
     End Function
+
+    ''' <summary>
+    ''' Points each copied ObjectReference at the copy of its object, or at the object itself when
+    ''' that was not copied.
+    ''' </summary>
+    Private Sub LinkReferences(copies As Dictionary(Of Object, Object))
+        For Each entry In copies.Where(Function(c) TypeOf c.Key Is DataTypes.ObjectReference).ToList
+            Dim target = DirectCast(entry.Key, DataTypes.ObjectReference).Obj
+            Dim copied As Object = Nothing
+            If target IsNot Nothing AndAlso copies.TryGetValue(target, copied) Then target = DirectCast(copied, DataTypes.ISerializable)
+            DirectCast(entry.Value, DataTypes.ObjectReference).Obj = target
+        Next
+    End Sub
 
     ''' <summary>
     ''' Compares keys by reference, so objects with their own Equals are still told apart.

@@ -22,9 +22,10 @@ Public Class ElementGrouping
     End Sub
 
     ''' <summary>
-    ''' The group of the elements of the given types (or types derived from them).
+    ''' The group of the elements of the given types (or types derived from them); callers pass
+    ''' one type or an array of them.
     ''' </summary>
-    Public Sub New(key As String, name As String, types As IEnumerable(Of Type))
+    Public Sub New(key As String, name As String, ParamArray types As Type())
         Me.New(key, name, Function(e As Element) e IsNot Nothing AndAlso types.Any(Function(t) t.IsInstanceOfType(e)))
         ElementTypesInGroup.AddRange(types)
     End Sub

@@ -982,5 +982,25 @@ Public Class Wall
     End Function
 #End Region
 
+#Region "Methods: sketches"
+    Public Overrides Function GetSketch(Document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, Optional forFloor As Floor = Nothing) As Sketch
+        Return New WallSketcher(Document).GetSketch2D(Me, selected, sketchType)
+    End Function
+
+    Public Overrides Property Visible3D As Boolean
+        Get
+            ' Shown in 3-D only while the building's walls and architectural elements are shown.
+            Return MyBase.Visible3D AndAlso Building.ViewSettings.Walls3D AndAlso Building.ViewSettings.ArchElements3D
+        End Get
+        Set(value As Boolean)
+            MyBase.Visible3D = value
+        End Set
+    End Property
+
+    Public Overrides Function GetSketch3D(Document As vdDocument, selected As Boolean) As Sketch
+        Return New WallSketcher(Document).GetSketch3D(Me, selected)
+    End Function
+#End Region
+
 End Class
 End Namespace

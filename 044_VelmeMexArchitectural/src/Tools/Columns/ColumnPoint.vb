@@ -143,7 +143,7 @@ Namespace Tools.Columns
 			Dim labeler As New VelmeMex.Architectural.Elements.Labeler(building)
 			Dim extraZ = GetExtraZ(Polyline, building)
 
-			Dim lowerSlab = building.Elements.OfType(Of Slab).Where(Function(s) s.Floor Is building.ActiveFloor).Where(Function(s) s.OuterPolyline.IntersectsOutline(Polyline) OrElse s.OuterPolyline.Includes(Polyline)).FirstOrDefault
+			Dim lowerSlab = building.Elements.OfType(Of Slab).Where(Function(s) s.Floor Is building.ActiveFloor.FloorAbove).Where(Function(s) s.OuterPolyline.IntersectsOutline(Polyline) OrElse s.OuterPolyline.Includes(Polyline)).FirstOrDefault
 			Dim higherSlab = building.Elements.OfType(Of Slab).Where(Function(s) s.Floor = building.ActiveFloor).Where(Function(s) s.OuterPolyline.IntersectsOutline(Polyline) OrElse s.OuterPolyline.Includes(Polyline)).FirstOrDefault
 
 			Dim height As Double = building.ToolSettings.ColumnHeight
