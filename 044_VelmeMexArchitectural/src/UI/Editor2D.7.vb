@@ -189,7 +189,7 @@ Partial Public NotInheritable Class Editor2D
             Case "contypesdlg"
                 Dim ctrl As Object
 
-                ctrl = "pnlProjectConstructionTypes"
+                ctrl = New pnlProjectConstructionTypes(_Building, Units)
                 If ctrl IsNot Nothing AndAlso TypeOf ctrl Is Control Then
                     Dim dlg As New Applications.WindowsForms.frmGenericDialog(_Strings.LocalizedString("ConstructionTypes"), "", DirectCast(ctrl, Control),
                                                                           Applications.Application.Current.Language)

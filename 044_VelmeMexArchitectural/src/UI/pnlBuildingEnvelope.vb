@@ -26,7 +26,7 @@ Public Class pnlBuildingEnvelope
     Public Sub New(building As Building, units As Units, extraTools As Tools.IEditingTools)
         InitializeComponent()
         Me.building = building
-        _pnlProjectConstructionTypes = New pnlProjectConstructionTypes() With {.Dock = DockStyle.Fill}
+        _pnlProjectConstructionTypes = New pnlProjectConstructionTypes(building, units) With {.Dock = DockStyle.Fill}
         _pnlOpeningTypes = New pnlProjectOpeningTypes(building) With {.Dock = DockStyle.Fill}
         For Each child As Object In {_pnlProjectConstructionTypes, _pnlOpeningTypes}
             AddHandler CType(child, IDataChanger).DataChanged, AddressOf DataChangedHandler

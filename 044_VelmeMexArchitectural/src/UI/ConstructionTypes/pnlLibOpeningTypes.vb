@@ -9,18 +9,25 @@ Namespace UI.ConstructionTypes
 ''' </summary>
 Public Class pnlLibOpeningTypes
     Inherits UserControl
-    Implements Global.VelmeMex.WindowsForms.IHasHelp
+    Implements Global.VelmeMex.WindowsForms.IHasHelp, Global.VelmeMex.WindowsForms.IReceivesActions, Undo.IDataChanger
 
     Private ReadOnly _Library As Libraries.OpeningTypes
     Private ReadOnly _List As New ListBox With {.Dock = DockStyle.Fill, .Name = "OpeningTypesList", .IntegralHeight = False}
-    Private ReadOnly _Editor As pnlEditOpeningType
+    Private WithEvents _Editor As pnlEditOpeningType
+
+    ''' <summary>
+    ''' Every change (an edit in the editor, an added or deleted type) marks the library form
+    ''' changed, which offers to save it.
+    ''' </summary>
+    Public Event DataChanged(cmd As Undo.Command, sender As Object) Implements Undo.IDataChanger.DataChanged
 
     Public Sub New()
         Name = "pnlLibOpeningTypes"
         _Library = New Libraries.OpeningTypes(LibraryType.User, New Units())
         _Editor = New pnlEditOpeningType(_Library.OpeningTypes.FirstOrDefault) With {.Dock = DockStyle.Fill}
         Dim left As New Panel With {.Dock = DockStyle.Left, .Width = 260}
-        Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 32}
+        ' The row grows to hold the buttons it wraps, so each of them stays on screen.
+        Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
         buttons.Controls.Add(NewButton("AddWindow", Global.VelmeMex.Applications.SimpleLocalization.L("Add window", "Νέο παράθυρο"), Sub() AddOpeningType(OpeningType.SubType.Window, "W", "Window")))
         buttons.Controls.Add(NewButton("AddDoor", Global.VelmeMex.Applications.SimpleLocalization.L("Add door", "Νέα πόρτα"), Sub() AddOpeningType(OpeningType.SubType.Door, "D", "Door")))
         buttons.Controls.Add(NewButton("Delete", Global.VelmeMex.Applications.SimpleLocalization.L("Delete", "Διαγραφή"), AddressOf DeleteSelected))
@@ -47,6 +54,7 @@ Public Class pnlLibOpeningTypes
     Private Sub AddOpeningType(type As OpeningType.SubType, prefix As String, name As String)
         Dim o As New OpeningType(prefix & (_Library.OpeningTypes.Count + 1), type, name, _Library.Units, "", "")
         _Library.OpeningTypes.Add(o)
+        RaiseEvent DataChanged(Nothing, Me)
         ReloadList()
         _List.SelectedItem = o
     End Sub
@@ -55,7 +63,27 @@ Public Class pnlLibOpeningTypes
         Dim o = TryCast(_List.SelectedItem, OpeningType)
         If o Is Nothing Then Return
         _Library.OpeningTypes.Remove(o)
+        RaiseEvent DataChanged(Nothing, Me)
         ReloadList()
+    End Sub
+
+    Private Sub Editor_DataChanged(cmd As Undo.Command, sender As Object) Handles _Editor.DataChanged
+        RaiseEvent DataChanged(cmd, sender)
+    End Sub
+
+    ''' <summary>
+    ''' "Save" (the library form's save) writes the library; other actions go to the editor.
+    ''' </summary>
+    Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements Global.VelmeMex.WindowsForms.IReceivesActions.Action
+        If cmd.ToLowerInvariant = "save" Then
+            _Library.Save()
+            Return True
+        End If
+        Return _Editor.Action(cmd, arg)
+    End Function
+
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements Global.VelmeMex.WindowsForms.IReceivesActions.ProcessKeyStroke
+        _Editor.ProcessKeyStroke(lAlt, lCtrl, lShift, KeyCode)
     End Sub
 
     Private Sub ReloadList()

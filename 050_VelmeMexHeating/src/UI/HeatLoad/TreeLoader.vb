@@ -84,6 +84,8 @@ Namespace UI.HeatLoad
         End Sub
 
         Public Function GetNodeNameAndHeatLoad(item As Object) As String
+            ' Room nodes are tagged with the architectural room; the texts are those of its heating room.
+            If TypeOf item Is VelmeMex.Architectural.Elements.Room Then item = project.GetRoom(CType(item, VelmeMex.Architectural.Elements.Room))
             Dim rooms As IEnumerable(Of Room) = GetRoomsOf(item)
             Dim powerU As String = Units.GetUnitDescription(project.Units.Unit_Power, False)
             ' An empty room set sums to 0, so such a node shows a load of 0 rather than failing.

@@ -28,12 +28,13 @@ Partial Public Class pnlRoom
 
     _Controls = New XControlList(Me, "Heating\pnlRoomHeatLosses", False)
     _Controls.Localize(VelmeMex.Applications.Application.Current.Language)
-    ' Every bound-control edit is re-raised as an undo-aware DataChanged and then recalculates the
-    ' room's heat load. The handler receives (control, command) but raises (command, control).
+    ' Every bound-control edit recalculates the room's heat load and is then re-raised as an
+    ' undo-aware DataChanged, so the tree shows the new loads. The handler receives (control,
+    ' command) but raises (command, control).
     AddHandler _Controls.ControlChangedData, _
       Sub(s As XControl, c As Undo.Command)
-        RaiseEvent DataChanged(c, s)
         UpdateHeatLoad()
+        RaiseEvent DataChanged(c, s)
       End Sub
 
     Localize()
