@@ -762,7 +762,9 @@ Public Class Wall
         _BoundingBox.ZMin = AbsoluteBottom
         _BoundingBox.ZMax = AbsoluteTop
         UpdateGrips()
-        If a.UpdateOverlaps AndAlso Floor IsNot Nothing AndAlso Floor.Building IsNot Nothing Then
+        ' Only a wall the building holds registers its overlaps on the floor; a copy (a move
+        ' preview) shares the floor but is not part of it.
+        If a.UpdateOverlaps AndAlso Floor IsNot Nothing AndAlso Floor.Building IsNot Nothing AndAlso Floor.Building.Contains(Me) Then
             Floor.RemoveOverlaps(Me)
             Floor.AddOverlaps(Me)
         End If
