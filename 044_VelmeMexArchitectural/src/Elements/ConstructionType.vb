@@ -101,6 +101,7 @@ Namespace Elements
         Private _HatchScale As New TDouble(1, , "N3", 0, , 0.1, , , , "Cat_Appearance")
         Private _FillColor As New TColor(Color.LightGray, True, , , "Cat_Appearance", SchemaInfo.PropType.ColorPicker)
         Private _FillBkColor As New TColor(Color.White, True, , , "Cat_Appearance", SchemaInfo.PropType.ColorPicker)
+        Private _TextColor As New TColor(Color.Black, True, , , "Cat_Appearance", SchemaInfo.PropType.ColorPicker)
         Private _PenColor As New TColor(Color.Black, True, , , "Cat_Appearance", SchemaInfo.PropType.ColorPicker)
         Private _FacadeHatchPattern As New TString("", True, , , "Cat_Appearance", SchemaInfo.PropType.Text)
         Private _FacadeHatchScale As New TDouble(1, , "N3", 0, , 0.1, , , , "Cat_Appearance")
@@ -363,6 +364,49 @@ Namespace Elements
             End Get
         End Property
 
+        ''' <summary>
+        ''' The internal surface resistance of EN ISO 6946 for the element's heat flow: 0.13 m²K/W
+        ''' horizontal (walls, columns, beams), 0.10 upwards (roofs), 0.17 downwards (slabs).
+        ''' </summary>
+        Public ReadOnly Property Ri_iso As Double
+            Get
+                Select Case ElementType
+                    Case ElementTypes.Roofs : Return 0.1
+                    Case ElementTypes.Slabs : Return 0.17
+                    Case Else : Return 0.13
+                End Select
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The external surface resistance of EN ISO 6946, 0.04 m²K/W for every heat flow.
+        ''' </summary>
+        Public ReadOnly Property Ra_iso As Double
+            Get
+                Return 0.04
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The external surface resistance the solar gains (Alpha_sc) act through: the outer air
+        ''' film's, else the standard one.
+        ''' </summary>
+        Public ReadOnly Property Rse As Double
+            Get
+                Return If(Ra > 0, Ra, Ra_iso)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The U as a share of the nearest prototype's U; 0 without a prototype.
+        ''' </summary>
+        Public ReadOnly Property RatioU As Double
+            Get
+                If PrototypeNearestU <= 0 Then Return 0
+                Return U / PrototypeNearestU
+            End Get
+        End Property
+
         Public Property Umax As Double
             Get
                 Return _Umax.Value
@@ -492,6 +536,19 @@ Namespace Elements
             Set(value As Color)
                 _FillColor.SystemColor = value
                 RaiseEvent Modified(Me, NameOf(FillColor))
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The colour of the type's texts in its drawings.
+        ''' </summary>
+        Public Property TextColor As Color
+            Get
+                Return _TextColor.SystemColor
+            End Get
+            Set(value As Color)
+                _TextColor.SystemColor = value
+                RaiseEvent Modified(Me, NameOf(TextColor))
             End Set
         End Property
 
