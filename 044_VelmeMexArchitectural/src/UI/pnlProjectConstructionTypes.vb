@@ -95,6 +95,7 @@ Public Class pnlProjectConstructionTypes
         Dim c = TryCast(_List.SelectedItem, ConstructionType)
         _Toolset.GetTool("AddConstructionType").Enabled = _Building IsNot Nothing
         _Toolset.GetTool("DeleteConstructionType").Enabled = c IsNot Nothing AndAlso Not IsUsed(c)
+        RaiseEvent UpdateVisualisedToolset(_Toolset.Ribbon, False)
     End Sub
 
 #Region "Implements"

@@ -1,0 +1,84 @@
+Imports TestClassAttribute = Microsoft.VisualStudio.TestTools.UnitTesting.TestClassAttribute
+Imports TestMethodAttribute = Microsoft.VisualStudio.TestTools.UnitTesting.TestMethodAttribute
+Imports TestInitializeAttribute = Microsoft.VisualStudio.TestTools.UnitTesting.TestInitializeAttribute
+Imports ClassInitializeAttribute = Microsoft.VisualStudio.TestTools.UnitTesting.ClassInitializeAttribute
+Imports TestContext = Microsoft.VisualStudio.TestTools.UnitTesting.TestContext
+Imports Assert = Microsoft.VisualStudio.TestTools.UnitTesting.Assert
+Imports VelmeMex.Architectural.Elements
+Imports VelmeMex.Tests
+
+Namespace Tests
+  ''' <summary>
+  ''' Building-model jobs as the program runs them: walls drawn in plan and 3-D, copy and paste of
+  ''' a wall, a column between two slabs, the project's construction types in the envelope tab.
+  ''' </summary>
+  <TestClass()> Public Class BuildingModelJobs
+
+    <ClassInitialize>
+    Public Shared Sub Initialize(tc As TestContext)
+      TestBed.Initialize(tc, True)
+    End Sub
+
+    <TestInitialize()>
+    Public Sub Init()
+      ClearBuilding()
+    End Sub
+
+    Private Shared Sub DrawBoxOfWalls()
+      ClickWallTool()
+      ClickBoxPoints(0, 0, 5, 4)
+      ClickFinishContextMenuItem()
+    End Sub
+
+    <TestMethod>
+    Public Sub BoxOfWalls_IsDrawnInPlanAnd3D()
+      DrawBoxOfWalls()
+      Dim walls = bld.Elements.OfType(Of Wall).ToList
+      Assert.AreEqual(4, walls.Count)
+      Dim sketches = pnl.Editor2d.ActiveFloorSketch.Sketches
+      Assert.IsTrue(walls.All(Function(w) sketches.Any(Function(s) s.Element Is w AndAlso s.Figures.Count > 0)))
+      Dim faces = pnl.Doc3d.Model.Entities.OfType(Of VectorDraw.Professional.vdFigures.vdPolyface).Count
+      Assert.IsTrue(faces >= 4, $"{faces} wall bodies in 3-D")
+    End Sub
+
+    <TestMethod>
+    Public Sub CopyAndPasteOfAWall_AddsAWall()
+      DrawBoxOfWalls()
+      ClickTool("Arrow")
+      bld.ActiveFloor.SetSelected(New List(Of Element) From {bld.Elements.OfType(Of Wall).First}, SelectionModifier.ReplaceCurrentSelection, True)
+      VelmeMex.Tests.Abbreviations.ClickRibbonButton("Copy")
+      VelmeMex.Tests.Abbreviations.ClickRibbonButton("Paste")
+      Dim walls = bld.Elements.OfType(Of Wall).ToList
+      Assert.AreEqual(5, walls.Count)
+      ' The pasted wall takes the project's own construction type, not a second copy of it.
+      Assert.AreSame(walls(0).ConstructionType, walls(4).ConstructionType)
+    End Sub
+
+    <TestMethod>
+    Public Sub ColumnBetweenTwoSlabs_SpansTheGap()
+      ClickSlabTool()
+      ClickBoxPoints(New Geometry.Box(New Geometry.Point(0, 0), New Geometry.Point(5, 5)), connect:=False)
+      Click(0, 0)
+      Dim upper As Slab = bld.Elements.OfType(Of Slab).Single
+      AddFloor(name:="Cellar", elevation:=-3)
+      ClickSlabTool()
+      ClickBoxPoints(New Geometry.Box(New Geometry.Point(0, 0), New Geometry.Point(5, 5)), connect:=False)
+      Click(0, 0)
+      Dim lower As Slab = bld.Elements.OfType(Of Slab).Last
+      ClickColumnTool()
+      Click(2, 2)
+      Dim c As Column = bld.Elements.OfType(Of Column).Single
+      Util.AssertDoublesAreEqual(lower.AbsoluteTop, c.HeightSpan.Bottom, 0.001)
+      Util.AssertDoublesAreEqual(upper.AbsoluteBottom, c.HeightSpan.Top, 0.001)
+    End Sub
+
+    <TestMethod>
+    Public Sub EnvelopeTab_AddsAConstructionTypeToTheProject()
+      Dim count = bld.ConstructionTypes.Count
+      VelmeMex.Tests.Abbreviations.ClickRibbonTab("TabBuildingEnvelope")
+      VelmeMex.Tests.Abbreviations.ClickRibbonButton("AddConstructionType")
+      Assert.AreEqual(count + 1, bld.ConstructionTypes.Count)
+    End Sub
+
+  End Class
+End Namespace
