@@ -23,5 +23,22 @@ Public Class LocalizedStringsTests
         Assert.AreEqual("Missing_Key not found", strings("Missing_Key"))
     End Sub
 
+    ''' <summary>
+    ''' The program's texts mark their placeholders with @, filled in order.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub FillsTheAtPlaceholdersOfTheProgramsTexts()
+        Dim resx As String = ResourceFiles.GetResxFile("LocalizedStringsAtTest", "English")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(resx))
+        Assert.IsTrue(ResourceFiles.Save(resx, New Dictionary(Of String, String) From {
+            {"AddedToLibrary", "@ engineers were added to the library"},
+            {"Msg_Moved", "@ moved to @"}
+        }))
+
+        Dim strings As New LocalizedStrings("LocalizedStringsAtTest_English")
+        Assert.AreEqual("3 engineers were added to the library", strings("AddedToLibrary", "3"))
+        Assert.AreEqual("W1 moved to Level 2", strings("Msg_Moved", "W1", "Level 2"))
+    End Sub
+
 End Class
 End Namespace

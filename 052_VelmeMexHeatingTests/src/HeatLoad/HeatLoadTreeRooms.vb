@@ -1,0 +1,45 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Architectural.Tests
+Imports VelmeMex.Heating.UI.HeatLoad
+Imports VelmeMex.Tests
+Namespace HeatLoad
+
+<TestClass()> Public Class HeatLoadTreeRooms
+
+    <ClassInitialize()> Public Shared Sub Init(ByVal context As TestContext)
+        TestBed.Initialize(context, True)
+    End Sub
+    <TestInitialize()> Public Sub TestInitialize()
+        Abbreviations.TestInitialize()
+    End Sub
+
+    ''' <summary>
+    ''' After a recalculation the room nodes of the heat-load tree show each room's text and load.
+    ''' </summary>
+    <TestMethod()> Public Sub RoomNodes_ShowTheirLoadAfterARecalculation()
+        ClearBuilding()
+        ClickBuildingModelRibbonTab()
+        ClickWallTool()
+        ClickBoxPoints(0, 0, 5, 5)
+        ClickRoomTool()
+        Click(2.5, 2.5)
+        Abbreviations.ClickHeatLoadRibbonTab()
+        Dim panel = VelmeMex.Tests.Abbreviations.GetPanel(Of pnlHeatLoad)()
+        panel.Action("Recalculate")
+        Dim tree = FindTree(panel)
+        Dim room = bld.Rooms.Single
+        Dim node = VelmeMex.WindowsForms.Treeview.GetAllNodesFlattened(tree).Single(Function(n) n.Tag Is room)
+        StringAssert.StartsWith(node.Text, room.Name)
+        StringAssert.Contains(node.Text, "=")
+    End Sub
+
+    Private Shared Function FindTree(c As Control) As TreeView
+        If TypeOf c Is TreeView Then Return CType(c, TreeView)
+        For Each child As Control In c.Controls
+            Dim t = FindTree(child)
+            If t IsNot Nothing Then Return t
+        Next
+        Return Nothing
+    End Function
+End Class
+End Namespace
