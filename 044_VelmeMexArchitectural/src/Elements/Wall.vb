@@ -762,7 +762,9 @@ Public Class Wall
         _BoundingBox.ZMin = AbsoluteBottom
         _BoundingBox.ZMax = AbsoluteTop
         UpdateGrips()
-        If a.UpdateOverlaps AndAlso Floor IsNot Nothing AndAlso Floor.Building IsNot Nothing Then
+        ' Only a wall the building holds registers its overlaps on the floor; a copy (a move
+        ' preview) shares the floor but is not part of it.
+        If a.UpdateOverlaps AndAlso Floor IsNot Nothing AndAlso Floor.Building IsNot Nothing AndAlso Floor.Building.Contains(Me) Then
             Floor.RemoveOverlaps(Me)
             Floor.AddOverlaps(Me)
         End If
@@ -979,6 +981,26 @@ Public Class Wall
 
     Public Overrides Function ToString() As String
         Return Name
+    End Function
+#End Region
+
+#Region "Methods: sketches"
+    Public Overrides Function GetSketch(Document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, Optional forFloor As Floor = Nothing) As Sketch
+        Return New WallSketcher(Document).GetSketch2D(Me, selected, sketchType)
+    End Function
+
+    Public Overrides Property Visible3D As Boolean
+        Get
+            ' Shown in 3-D only while the building's walls and architectural elements are shown.
+            Return MyBase.Visible3D AndAlso Building.ViewSettings.Walls3D AndAlso Building.ViewSettings.ArchElements3D
+        End Get
+        Set(value As Boolean)
+            MyBase.Visible3D = value
+        End Set
+    End Property
+
+    Public Overrides Function GetSketch3D(Document As vdDocument, selected As Boolean) As Sketch
+        Return New WallSketcher(Document).GetSketch3D(Me, selected)
     End Function
 #End Region
 
