@@ -198,7 +198,32 @@ namespace VectorDraw.Professional.ActionUtilities
         public static bool ZoomOut_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(0.5); return doc != null; }
         public static bool ZoomW_Ex(vdDocument doc) { return Interactive(doc, "ZoomW"); }
         public static bool ZoomP_Ex(vdDocument doc) { return Interactive(doc, "ZoomP"); }
-        public static bool PrintEx(vdDocument doc) { return Interactive(doc, "Print"); }
+        /// <summary>
+        /// Prints the active layout as its printer is set: the print dialog chooses the printer;
+        /// "print to file" asks for a PDF file name and writes the PDF there. False when cancelled
+        /// or when nothing could be printed.
+        /// </summary>
+        public static bool PrintEx(vdDocument doc)
+        {
+            if (doc?.ActiveLayOut == null) return false;
+            var printer = doc.ActiveLayOut.Printer;
+            using (var dlg = new PrintDialog { AllowPrintToFile = true, UseEXDialog = true })
+            {
+                if (!string.IsNullOrEmpty(printer.PrinterName) && !printer.PrinterName.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase))
+                    dlg.PrinterSettings.PrinterName = printer.PrinterName;
+                if (dlg.ShowDialog() != DialogResult.OK) return false;
+                if (dlg.PrinterSettings.PrintToFile)
+                {
+                    using (var sfd = new SaveFileDialog { Filter = "PDF Files (*.pdf)|*.pdf", DefaultExt = "pdf", AddExtension = true })
+                    {
+                        if (sfd.ShowDialog() != DialogResult.OK) return false;
+                        printer.PrinterName = sfd.FileName;
+                    }
+                }
+                else printer.PrinterName = dlg.PrinterSettings.PrinterName;
+                return printer.PrintOut();
+            }
+        }
         public static bool GetDistanceEx(vdDocument doc) { return Interactive(doc, "Dist"); }
         public static bool EditAttribEx(vdDocument doc) { return Interactive(doc, "EditAttrib"); }
         public static bool AddAttributeEx(vdDocument doc) { return Interactive(doc, "AddAttribute"); }

@@ -331,14 +331,20 @@ namespace VectorDraw.Professional.vdObjects
         public string PrinterName { get; set; } = "";
 
         /// <summary>
-        /// Prints the print window (the layout's extents when none) on the printer, drawn as the
-        /// lines through each figure's points. False when no printer could print it.
+        /// Prints the print window (the layout's extents when none) on the printer, fitted to the
+        /// page's margins. A PrinterName that is a .pdf file name writes that PDF instead, on the
+        /// chosen paper. False when no printer could print it.
         /// </summary>
         public bool PrintOut()
         {
             var layout = Layout;
             if (layout == null) return false;
             var box = PrintWindow != null && !PrintWindow.IsEmpty ? PrintWindow : layout.GetExtents();
+            if (string.Equals(System.IO.Path.GetExtension(PrinterName ?? ""), ".pdf", StringComparison.OrdinalIgnoreCase))
+            {
+                var flags = layout.Document?.FileProperties.PDFExportProperties ?? vdFileProperties.PDFExportPropertiesFlags.None;
+                return layout.ExportPdf(PrinterName, box, PaperName, LandScape, (flags & vdFileProperties.PDFExportPropertiesFlags.SetColorToBlack) != 0);
+            }
             try
             {
                 using (var pd = new System.Drawing.Printing.PrintDocument())
@@ -348,7 +354,11 @@ namespace VectorDraw.Professional.vdObjects
                     pd.DefaultPageSettings.Landscape = LandScape;
                     pd.PrintPage += (s, e) =>
                     {
-                        layout.RenderToGraphics(e.Graphics, box, e.MarginBounds.Width, e.MarginBounds.Height);
+                        if (box != null && !box.IsEmpty)
+                        {
+                            e.Graphics.TranslateTransform(e.MarginBounds.Left, e.MarginBounds.Top);
+                            layout.RenderToGraphics(e.Graphics, layout.ToViewBox(box), e.MarginBounds.Width, e.MarginBounds.Height);
+                        }
                         e.HasMorePages = false;
                     };
                     pd.Print();

@@ -1,10 +1,15 @@
 // Stand-in for the VectorDraw CAD engine's controls: vdControls.vdFramedControl (the framed
 // drawing control), VectorDraw.Professional.Control.VectorDrawBaseControl (the drawing surface)
 // and VectorDraw.Professional.Components.vdDocumentComponent (a document without a control).
-// Plain WinForms controls holding a document; nothing is drawn on screen.
+// Plain WinForms controls holding a document. The drawing control paints the active layout's
+// figures through its view (FigurePainter), turns the mouse pixel into the drawing point of the
+// running action before it raises a mouse event, zooms on the wheel and pans on a middle drag.
 using System;
 using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
+using VectorDraw.Geometry;
 using VectorDraw.Professional.vdObjects;
 
 namespace VectorDraw.Professional.Control
@@ -39,6 +44,7 @@ namespace VectorDraw.Professional.Control
                 if (_document == null)
                 {
                     _document = new vdDocument();
+                    _document.ActionControl = this;
                     _document.AfterNewDocument += OnDocumentNew;
                     InitializeDocument?.Invoke(_document);
                     AfterNewDocument?.Invoke(this, EventArgs.Empty);
@@ -51,8 +57,10 @@ namespace VectorDraw.Professional.Control
         {
             if (_document != null) _document.AfterNewDocument -= OnDocumentNew;
             _document = document;
+            Invalidate();
             if (document != null)
             {
+                document.ActionControl = this;
                 document.AfterNewDocument += OnDocumentNew;
                 InitializeDocument?.Invoke(document);
                 AfterNewDocument?.Invoke(this, EventArgs.Empty);
@@ -75,10 +83,104 @@ namespace VectorDraw.Professional.Control
             return cancel;
         }
 
-        protected override void OnMouseDown(MouseEventArgs e) { bool c = false; vdMouseDown?.Invoke(e, ref c); if (!c) base.OnMouseDown(e); }
-        protected override void OnMouseUp(MouseEventArgs e) { bool c = false; vdMouseUp?.Invoke(e, ref c); if (!c) base.OnMouseUp(e); }
-        protected override void OnMouseMove(MouseEventArgs e) { bool c = false; vdMouseMove?.Invoke(e, ref c); if (!c) base.OnMouseMove(e); }
-        protected override void OnMouseWheel(MouseEventArgs e) { bool c = false; vdMouseWheel?.Invoke(e, ref c); if (!c) base.OnMouseWheel(e); }
+        public VectorDrawBaseControl()
+        {
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.UserPaint | ControlStyles.ResizeRedraw, true);
+        }
+
+        /// <summary>World to pixels of the active layout's view in this control.</summary>
+        private Matrix ToPixel(vdLayout layout)
+        {
+            return ((VectorDraw.Render.vdRender)layout.ActiveActionRender).World2Pixelmatrix;
+        }
+
+        /// <summary>Sets the running action's cursor point to the drawing point under the pixel.</summary>
+        private void SetCursorPoint(Point pixel)
+        {
+            var layout = _document?.ActiveLayOut;
+            var action = layout?.ActiveAction;
+            if (action == null) return;
+            var toPixel = ToPixel(layout);
+            var p = toPixel.GetInvertion().Transform(new gPoint(pixel.X, pixel.Y, 0));
+            action.Render.World2Pixelmatrix = toPixel;
+            action.OrthoPoint = new gPoint(p.x, p.y, 0);
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            var doc = _document;
+            var layout = doc?.ActiveLayOut;
+            Color bk = doc?.Background ?? BackColor;
+            e.Graphics.Clear(bk);
+            if (layout == null) return;
+            e.Graphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
+            var canvas = new VectorDraw.Render.GdiCanvas(e.Graphics);
+            var toPixel = ToPixel(layout);
+            VectorDraw.Render.FigurePainter.Paint(canvas, layout.Entities, toPixel, false, bk);
+            if (layout.ActiveAction != null) VectorDraw.Render.FigurePainter.Paint(canvas, layout.ActiveAction.Render.Drawn, toPixel, false, bk);
+            doc.RaiseDrawAfter(layout.ActiveAction?.Render);
+            base.OnPaint(e);
+        }
+
+        private Point? _panFrom;
+
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            Focus();
+            SetCursorPoint(e.Location);
+            bool c = false; vdMouseDown?.Invoke(e, ref c);
+            if (!c && e.Button == MouseButtons.Middle && _document != null && _document.OnActionStart("BaseAction_ActionPan")) _panFrom = e.Location;
+            if (!c) base.OnMouseDown(e);
+            Invalidate();
+        }
+
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            SetCursorPoint(e.Location);
+            _panFrom = null;
+            bool c = false; vdMouseUp?.Invoke(e, ref c);
+            if (!c) base.OnMouseUp(e);
+            Invalidate();
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            var layout = _document?.ActiveLayOut;
+            if (_panFrom.HasValue && layout != null)
+            {
+                double px = layout.PixelSize;
+                layout.ViewCenter = new gPoint(layout.ViewCenter.x - (e.X - _panFrom.Value.X) * px, layout.ViewCenter.y + (e.Y - _panFrom.Value.Y) * px, layout.ViewCenter.z);
+                _panFrom = e.Location;
+            }
+            SetCursorPoint(e.Location);
+            bool c = false; vdMouseMove?.Invoke(e, ref c);
+            if (!c) base.OnMouseMove(e);
+            var action = layout?.ActiveAction;
+            if (action != null)
+            {
+                action.Render.Clear();
+                RaiseActionDraw(action, false);
+            }
+            Invalidate();
+        }
+
+        /// <summary>The wheel zooms about the point under the mouse (0.8 of the view a notch in, 1.25 out).</summary>
+        protected override void OnMouseWheel(MouseEventArgs e)
+        {
+            SetCursorPoint(e.Location);
+            bool c = false; vdMouseWheel?.Invoke(e, ref c);
+            var layout = _document?.ActiveLayOut;
+            if (!c && layout != null && e.Delta != 0)
+            {
+                var at = layout.ActiveAction?.OrthoPoint ?? layout.ViewCenter;
+                double f = e.Delta > 0 ? 0.8 : 1.25;
+                layout.ViewCenter = new gPoint(at.x + (layout.ViewCenter.x - at.x) * f, at.y + (layout.ViewCenter.y - at.y) * f, layout.ViewCenter.z);
+                layout.ViewSize *= f;
+                Invalidate();
+            }
+            if (!c) base.OnMouseWheel(e);
+        }
+
         protected override void OnMouseLeave(EventArgs e) { bool c = false; vdMouseLeave?.Invoke(e, ref c); if (!c) base.OnMouseLeave(e); }
     }
 }

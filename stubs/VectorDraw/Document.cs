@@ -1,7 +1,8 @@
 // Stand-in for VectorDraw.Professional.vdObjects.vdDocument and vdLayout (the VectorDraw CAD
-// engine's drawing document). The document keeps its layouts, layers, blocks and tables; "view"
-// calls (zoom, redraw) only record the view box. Open/SaveAs read and write the stand-in's own
-// plain text format (see DrawingFile).
+// engine's drawing document). The document keeps its layouts, layers, blocks and tables; the
+// zooms set the active layout's view and a redraw repaints the drawing control that shows it.
+// Open/SaveAs read and write the stand-in's own plain text format (see DrawingFile), SaveAs a
+// .pdf file writes a PDF of the active layout (see PdfExport).
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -34,9 +35,15 @@ namespace VectorDraw.Professional.vdObjects
             var b = Entities.GetBoundingBox();
             if (b.IsEmpty) return;
             ViewCenter = b.MidPoint;
-            ViewSize = Math.Max(b.Height, b.Width);
+            // The view size is the view's height: a wide drawing takes the height its width
+            // needs in the control's shape.
+            var c = Document?.ActionControl;
+            double aspect = c != null && c.Width > 0 && c.Height > 0 ? (double)c.Height / c.Width : 1;
+            ViewSize = Math.Max(b.Height, b.Width * aspect);
+            if (ViewSize <= 0) ViewSize = 10;
+            Document?.ActionControl?.Invalidate();
         }
-        public void ZoomScale(double scale) { if (scale != 0) ViewSize /= scale; }
+        public void ZoomScale(double scale) { if (scale != 0) ViewSize /= scale; Document?.ActionControl?.Invalidate(); }
     }
 
     [Serializable]
@@ -108,10 +115,19 @@ namespace VectorDraw.Professional.vdObjects
         public void ClearLayoutEntities() { Model.Entities.RemoveAll(); }
         public void ZoomExtents() { ActiveLayOut.ZoomExtents(); }
         public void ZoomScale(double scale) { ActiveLayOut.ZoomScale(scale); }
-        public void ZoomWindow(gPoint p1, gPoint p2) { var b = new Box(p1, p2); ActiveLayOut.ViewCenter = b.MidPoint; ActiveLayOut.ViewSize = Math.Max(b.Width, b.Height); }
-        public void Redraw(bool refresh) { }
-        public void Update() { }
-        public void Invalidate() { }
+        public void ZoomWindow(gPoint p1, gPoint p2)
+        {
+            var b = new Box(p1, p2);
+            var c = ActionControl;
+            double aspect = c != null && c.Width > 0 && c.Height > 0 ? (double)c.Height / c.Width : 1;
+            ActiveLayOut.ViewCenter = b.MidPoint;
+            ActiveLayOut.ViewSize = Math.Max(b.Height, b.Width * aspect);
+            Redraw(true);
+        }
+        /// <summary>Repaints the drawing control that shows the document.</summary>
+        public void Redraw(bool refresh) { ActionControl?.Invalidate(); }
+        public new void Update() { ActionControl?.Invalidate(); }
+        public new void Invalidate() { ActionControl?.Invalidate(); }
 
         /// <summary>Finds an object by handle among the layouts' figures, layers and blocks.</summary>
         public vdPrimary FindFromHandle(long handle)
@@ -139,9 +155,10 @@ namespace VectorDraw.Professional.vdObjects
             }
         }
 
-        /// <summary>Writes the model's figures, layers and blocks in the stand-in's text format.</summary>
+        /// <summary>Writes the model's figures, layers and blocks in the stand-in's text format; a .pdf file as a PDF of the active layout.</summary>
         public bool SaveAs(string fileName)
         {
+            if (string.Equals(System.IO.Path.GetExtension(fileName ?? ""), ".pdf", StringComparison.OrdinalIgnoreCase)) return SavePdf(fileName);
             try
             {
                 DrawingFile.Write(this, fileName);

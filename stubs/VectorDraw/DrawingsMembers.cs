@@ -403,25 +403,34 @@ namespace VectorDraw.Professional.vdObjects
             set { if (value == null) return; var inv = value.GetInvertion(); ViewCenter = new gPoint(inv.A03, inv.A13, inv.A23); }
         }
 
-        /// <summary>Draws the figures inside the box (view coordinates) into a width x height area of g.</summary>
+        /// <summary>
+        /// Draws the figures inside the box (view coordinates) into a width x height area of g,
+        /// the box centred and scaled to fit, through the stand-in's one drawing routine.
+        /// </summary>
         public void RenderToGraphics(Graphics g, Box box, int width, int height)
         {
             if (g == null || box == null || box.IsEmpty) return;
-            Matrix toView = World2ViewMatrix;
-            double w = Math.Max(box.Width, 1e-9), h = Math.Max(box.Height, 1e-9);
+            VectorDraw.Render.FigurePainter.Paint(new VectorDraw.Render.GdiCanvas(g), Entities, FitMatrix(box, width, height), false, Color.White);
+        }
+
+        /// <summary>World to the pixels of a width x height area that the view box (view coordinates) fits, centred.</summary>
+        internal Matrix FitMatrix(Box viewBox, double width, double height)
+        {
+            double w = Math.Max(viewBox.Width, 1e-9), h = Math.Max(viewBox.Height, 1e-9);
             double s = Math.Min(width / w, height / h);
-            foreach (var f in Entities)
-            {
-                if (!f.Visible || f.Deleted) continue;
-                var pts = f.GetDefinitionPoints().Select(p => toView.Transform(p))
-                    .Select(p => new PointF((float)((p.x - box.Left) * s), (float)(height - (p.y - box.Bottom) * s))).ToArray();
-                Color c = f.PenColor.IsForGround || f.PenColor.ByLayer || f.PenColor.ByBlock ? Color.Black : f.PenColor.SystemColor;
-                using (var pen = new Pen(c))
-                {
-                    if (pts.Length > 1) g.DrawLines(pen, pts);
-                    else if (pts.Length == 1) g.DrawRectangle(pen, pts[0].X, pts[0].Y, 1, 1);
-                }
-            }
+            var m = World2ViewMatrix;
+            m.TranslateMatrix(-viewBox.MidPoint.x, -viewBox.MidPoint.y, 0);
+            m.ScaleMatrix(s, -s, s);
+            m.TranslateMatrix(width / 2, height / 2, 0);
+            return m;
+        }
+
+        /// <summary>The box of drawing units (world) in view coordinates.</summary>
+        internal Box ToViewBox(Box worldBox)
+        {
+            var b = new Box(worldBox);
+            b.TransformBy(World2ViewMatrix);
+            return b;
         }
     }
 
