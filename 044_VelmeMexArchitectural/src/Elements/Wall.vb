@@ -915,7 +915,8 @@ Public Class Wall
 
     ''' <summary>
     ''' The small triangle drawn on the exterior face, pointing outwards, that marks an external
-    ''' wall; its size follows the face length (a tenth of it, 0.05 to 0.3).
+    ''' wall, and the face's orientation (N, NNE, ...) from northAngle (degrees) beyond its tip; its
+    ''' size follows the face length (a tenth of it, 0.05 to 0.3).
     ''' </summary>
     Public Shared Function GetOrientationTriangle(exteriorLine As Line, northAngle As Double, document As vdDocument) As List(Of vdFigure)
         Dim result As New List(Of vdFigure)
@@ -933,6 +934,15 @@ Public Class Wall
         pl.Flag = VectorDraw.Professional.Constants.VdConstPlineFlag.PlFlagCLOSE
         pl.PenColor.SystemColor = Color.Black
         result.Add(pl)
+        ' The tip is labelled with the face's compass orientation: its azimuth is the north angle
+        ' less the outward drawing angle, as OrientationAngle gives it for a wall.
+        Dim azimuth = (northAngle - (a + PI / 2) * 180 / PI) Mod 360
+        If azimuth < 0 Then azimuth += 360
+        Dim label As New vdText(document, Coordinates.GetNormalizedOrientation(azimuth).ToString(), mid.Polar(a + PI / 2, size * 1.3).TogPoint, size * 0.8)
+        label.HorJustify = VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorCenter
+        label.VerJustify = VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerCen
+        label.PenColor.SystemColor = Color.Black
+        result.Add(label)
         Return result
     End Function
 

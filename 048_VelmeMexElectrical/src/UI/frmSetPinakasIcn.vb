@@ -5,8 +5,8 @@ Namespace UI
     ''' <summary>
     ''' Chooses the breaking capacity the protective devices of a board are to have: the rated
     ''' short-circuit capacity Icn of its MCBs and the ultimate capacity Icu of its MCCBs and ACBs
-    ''' (kA). Both start at the smallest standard value not below the board's prospective
-    ''' short-circuit current Ik.
+    ''' (kA). Each starts at the smallest standard value not below the board's prospective
+    ''' short-circuit current Ik nor the settings' minimum for that kind (MCB_Icn_min, MCCB_Icu_min).
     ''' </summary>
     Public Class frmSetPinakasIcn
         Inherits System.Windows.Forms.Form
@@ -46,17 +46,18 @@ Namespace UI
             Controls.AddRange({LabelIk, CheckMCBs, ComboIcn, CheckMCCBs, ComboIcu, OK_Button, Cancel_Button})
             AcceptButton = OK_Button
             CancelButton = Cancel_Button
-            Fill(ComboIcn, StandardIcn, ik)
-            Fill(ComboIcu, StandardIcu, ik)
+            ' Neither starts below the minimum the project's settings ask of that kind of device.
+            Fill(ComboIcn, StandardIcn, System.Math.Max(ik, settings.MCB_Icn_min))
+            Fill(ComboIcu, StandardIcu, System.Math.Max(ik, settings.MCCB_Icu_min))
         End Sub
 
-        ''' <summary>Lists the values and selects the first one not below ik (the largest when none is).</summary>
-        Private Shared Sub Fill(combo As ComboBox, values As Double(), ik As Double)
+        ''' <summary>Lists the values and selects the first one not below least (the largest when none is).</summary>
+        Private Shared Sub Fill(combo As ComboBox, values As Double(), least As Double)
             combo.Items.Clear()
             For Each v In values
                 combo.Items.Add(v)
             Next
-            Dim idx = Array.FindIndex(values, Function(v) v >= ik)
+            Dim idx = Array.FindIndex(values, Function(v) v >= least)
             combo.SelectedIndex = If(idx < 0, values.Length - 1, idx)
         End Sub
 
