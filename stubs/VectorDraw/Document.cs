@@ -39,7 +39,8 @@ namespace VectorDraw.Professional.vdObjects
             // needs in the control's shape.
             var c = Document?.ActionControl;
             double aspect = c != null && c.Width > 0 && c.Height > 0 ? (double)c.Height / c.Width : 1;
-            ViewSize = Math.Max(b.Height, b.Width * aspect);
+            // A twentieth is left free around the drawing.
+            ViewSize = Math.Max(b.Height, b.Width * aspect) * 1.05;
             if (ViewSize <= 0) ViewSize = 10;
             Document?.ActionControl?.Invalidate();
         }

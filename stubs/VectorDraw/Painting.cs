@@ -19,7 +19,7 @@ namespace VectorDraw.Render
     internal interface IFigureCanvas
     {
         void Lines(PointF[] points, Color color);
-        /// <summary>Text with its anchor at <paramref name="at"/>, <paramref name="height"/> pixels high, turned <paramref name="angle"/> degrees (clockwise on the page); hAlign 0 left, 0.5 centre, 1 right; vAlign 0 baseline, 0.5 middle, 1 top.</summary>
+        /// <summary>Text with its anchor at <paramref name="at"/>, <paramref name="height"/> pixels high, turned <paramref name="angle"/> degrees (clockwise on the page); hAlign 0 left, 0.5 centre, 1 right; vAlign: the anchor's height over the baseline, in text heights (0 baseline, 0.5 middle, 1 top).</summary>
         void Text(string text, PointF at, float height, float angle, float hAlign, float vAlign, Color color);
         void Image(Image image, PointF upperLeft, PointF upperRight, PointF lowerLeft);
     }
@@ -225,7 +225,9 @@ namespace VectorDraw.Render
             float angle = (float)(Math.Atan2(dir.Y - at.Y, dir.X - at.X) * 180 / Math.PI);
             float hAlign = t.HorJustify == VdConstHorJust.VdTextHorCenter || t.HorJustify == VdConstHorJust.VdTextHorMid ? 0.5f
                 : t.HorJustify == VdConstHorJust.VdTextHorRight ? 1f : 0f;
-            float vAlign = t.VerJustify == VdConstVerJust.VdTextVerCen || t.HorJustify == VdConstHorJust.VdTextHorMid ? 0.5f : t.VerJustify == VdConstVerJust.VdTextVerTop ? 1f : 0f;
+            // Bottom puts the descenders' bottom (0.3 of the height below the baseline) on the point.
+            float vAlign = t.VerJustify == VdConstVerJust.VdTextVerCen || t.HorJustify == VdConstHorJust.VdTextHorMid ? 0.5f
+                : t.VerJustify == VdConstVerJust.VdTextVerTop ? 1f : t.VerJustify == VdConstVerJust.VdTextVerBottom ? -0.3f : 0f;
             cv.Text(t.TextString, at, h, angle, hAlign, vAlign, c);
         }
 
