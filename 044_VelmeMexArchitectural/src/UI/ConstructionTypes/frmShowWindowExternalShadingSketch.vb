@@ -60,6 +60,8 @@ Public Class frmShowWindowExternalShadingSketch
             doc.vdDoc.Redraw(True)
             Return
         End If
+        ' The sketcher fills its sun rectangles with the document's first hatch pattern, the solid one.
+        If doc.vdDoc.HatchPatterns.Count = 0 Then doc.vdDoc.HatchPatterns.AddItem(New VectorDraw.Professional.vdPrimaries.vdHatchPattern(doc.vdDoc, "SOLID"))
         Dim location = DirectCast(_ExtraTools.Project, VelmeMex.Architectural.IProjectWithLocation).GetLocationName()
         Dim sketcher As New LocalShadingSketcher(_Opening.LocalShading, _Opening.Building.Latitude, location, _ExtraTools.Project.Code)
         If cbWhen.SelectedIndex < 12 Then
