@@ -103,8 +103,8 @@ Public Class Documents
     End Function
 
     ''' <summary>
-    ''' Draws the figures of the active layout into a Width x Height image on BackColor, each as the
-    ''' lines through its definition points. The drawing is fitted to the image with Margin (a
+    ''' Draws the figures of the active layout into a Width x Height image on BackColor, as the
+    ''' layout renders them (RenderToGraphics). The drawing is fitted to the image with Margin (a
     ''' fraction of the image) on every side, keeping its proportions unless Stretch. With
     ''' ZoomExtents the document's view is also zoomed to its extents.
     ''' </summary>
@@ -123,24 +123,19 @@ Public Class Documents
             If box.IsEmpty Then Return bmp
             Dim mx As Double = bmp.Width * Margin, my As Double = bmp.Height * Margin
             Dim w As Double = System.Math.Max(box.Width, 0.000000001), h As Double = System.Math.Max(box.Height, 0.000000001)
-            Dim sx As Double = (bmp.Width - 2 * mx) / w, sy As Double = (bmp.Height - 2 * my) / h
-            If Not Stretch Then
-                sx = System.Math.Min(sx, sy)
-                sy = sx
+            Dim aw As Double = bmp.Width - 2 * mx, ah As Double = bmp.Height - 2 * my
+            Dim viewBox As New Box(box)
+            viewBox.TransformBy(Document.ActiveLayOut.World2ViewMatrix)
+            g.TranslateTransform(CSng(mx), CSng(my))
+            If Stretch Then
+                ' Drawn at its own proportions into an area of its shape, which is then stretched
+                ' to the image's.
+                Dim s = System.Math.Min(aw / w, ah / h)
+                g.ScaleTransform(CSng(aw / (w * s)), CSng(ah / (h * s)))
+                Document.ActiveLayOut.RenderToGraphics(g, viewBox, CInt(w * s), CInt(h * s))
+            Else
+                Document.ActiveLayOut.RenderToGraphics(g, viewBox, CInt(aw), CInt(ah))
             End If
-            Dim toPixel = Function(p As gPoint) New PointF(CSng(mx + (p.x - box.Min.x) * sx), CSng(bmp.Height - my - (p.y - box.Min.y) * sy))
-            For Each f As vdFigure In Document.ActiveLayOut.Entities
-                If Not f.Visible Then Continue For
-                Dim pts = f.GetDefinitionPoints().Cast(Of gPoint)().Select(toPixel).ToArray()
-                Dim c As Color = If(f.PenColor.IsForGround OrElse f.PenColor.ByLayer OrElse f.PenColor.ByBlock, If(BackColor.GetBrightness() > 0.5, Color.Black, Color.White), f.PenColor.SystemColor)
-                Using pen As New Pen(c)
-                    If pts.Length > 1 Then
-                        g.DrawLines(pen, pts)
-                    ElseIf pts.Length = 1 Then
-                        g.DrawRectangle(pen, pts(0).X, pts(0).Y, 1, 1)
-                    End If
-                End Using
-            Next
         End Using
         Return bmp
     End Function
