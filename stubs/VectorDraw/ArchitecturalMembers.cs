@@ -281,7 +281,7 @@ namespace VectorDraw.Professional.vdObjects
     public partial class vdCommandAction
     {
         /// <summary>Turns the view to look from eye towards target: the view centre becomes target.</summary>
-        public void LookAt(gPoint eye, gPoint target) { if (target != null) _doc.ActiveLayOut.ViewCenter = new gPoint(target); }
+        public void LookAt(gPoint eye, gPoint target) { if (eye != null && target != null) _doc.ActiveLayOut.LookAt(eye, target); }
         /// <summary>A 3-D view command (VTOP, VISE, RENDER...): the stand-in keeps the render mode it names.</summary>
         public void View3D(string command)
         {

@@ -34,7 +34,10 @@ namespace VectorDraw.Professional.vdObjects
         {
             var b = Entities.GetBoundingBox();
             if (b.IsEmpty) return;
-            ViewCenter = b.MidPoint;
+            // The box as the view sees it, through the view's turn.
+            var r = ViewRotation;
+            b.TransformBy(r);
+            ViewCenter = r.GetInvertion().Transform(b.MidPoint);
             // The view size is the view's height: a wide drawing takes the height its width
             // needs in the control's shape.
             var c = Document?.ActionControl;
@@ -118,10 +121,12 @@ namespace VectorDraw.Professional.vdObjects
         public void ZoomScale(double scale) { ActiveLayOut.ZoomScale(scale); }
         public void ZoomWindow(gPoint p1, gPoint p2)
         {
+            var r = ActiveLayOut.ViewRotation;
             var b = new Box(p1, p2);
+            b.TransformBy(r);
             var c = ActionControl;
             double aspect = c != null && c.Width > 0 && c.Height > 0 ? (double)c.Height / c.Width : 1;
-            ActiveLayOut.ViewCenter = b.MidPoint;
+            ActiveLayOut.ViewCenter = r.GetInvertion().Transform(b.MidPoint);
             ActiveLayOut.ViewSize = Math.Max(b.Height, b.Width * aspect);
             Redraw(true);
         }

@@ -394,13 +394,43 @@ namespace VectorDraw.Professional.vdObjects
 
     public partial class vdLayout
     {
-        /// <summary>World to view: the view centre moved to the origin.</summary>
+        [NonSerialized] private Matrix _viewRotation;
+
+        /// <summary>The view's turn, world directions to view directions (identity: looking down on the XY plane).</summary>
+        internal Matrix ViewRotation { get { return _viewRotation ?? new Matrix(); } set { _viewRotation = value; } }
+
+        /// <summary>World to view: the view centre moved to the origin, then the view's turn.</summary>
         public Matrix World2ViewMatrix
         {
-            get { var m = new Matrix(); m.TranslateMatrix(-ViewCenter.x, -ViewCenter.y, -ViewCenter.z); return m; }
-            // The layout keeps no view rotation: a view given by its matrix keeps the point that
-            // the matrix takes to the view origin as the new view centre.
-            set { if (value == null) return; var inv = value.GetInvertion(); ViewCenter = new gPoint(inv.A03, inv.A13, inv.A23); }
+            get { var m = new Matrix(); m.TranslateMatrix(-ViewCenter.x, -ViewCenter.y, -ViewCenter.z); m.Multiply(ViewRotation); return m; }
+            // A view given by its matrix keeps the point that the matrix takes to the view origin
+            // as the new view centre, and the rest of the matrix as its turn.
+            set
+            {
+                if (value == null) return;
+                var inv = value.GetInvertion();
+                ViewCenter = new gPoint(inv.A03, inv.A13, inv.A23);
+                var r = new Matrix(); r.TranslateMatrix(ViewCenter); r.Multiply(value);
+                _viewRotation = r;
+            }
+        }
+
+        /// <summary>Turns the view to look from eye towards target, world Z up, target at the view centre.</summary>
+        internal void LookAt(gPoint eye, gPoint target)
+        {
+            var z = new Vector(target, eye);
+            if (z.Length < 1e-12) return;
+            z.Normalize();
+            var x = new Vector(0, 0, 1).Cross(z);
+            // Looking straight down or up keeps the plan's X to the right.
+            if (x.Length < 1e-9) x = new Vector(1, 0, 0); else x.Normalize();
+            var y = z.Cross(x);
+            var r = new Matrix();
+            r.A00 = x.x; r.A01 = x.y; r.A02 = x.z;
+            r.A10 = y.x; r.A11 = y.y; r.A12 = y.z;
+            r.A20 = z.x; r.A21 = z.y; r.A22 = z.z;
+            _viewRotation = r;
+            ViewCenter = new gPoint(target);
         }
 
         /// <summary>
