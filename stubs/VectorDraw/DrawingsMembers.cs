@@ -394,34 +394,73 @@ namespace VectorDraw.Professional.vdObjects
 
     public partial class vdLayout
     {
-        /// <summary>World to view: the view centre moved to the origin.</summary>
+        [NonSerialized] private Matrix _viewRotation;
+
+        /// <summary>The view's turn, world directions to view directions (identity: looking down on the XY plane).</summary>
+        internal Matrix ViewRotation { get { return _viewRotation ?? new Matrix(); } set { _viewRotation = value; } }
+
+        /// <summary>World to view: the view centre moved to the origin, then the view's turn.</summary>
         public Matrix World2ViewMatrix
         {
-            get { var m = new Matrix(); m.TranslateMatrix(-ViewCenter.x, -ViewCenter.y, -ViewCenter.z); return m; }
-            // The layout keeps no view rotation: a view given by its matrix keeps the point that
-            // the matrix takes to the view origin as the new view centre.
-            set { if (value == null) return; var inv = value.GetInvertion(); ViewCenter = new gPoint(inv.A03, inv.A13, inv.A23); }
+            get { var m = new Matrix(); m.TranslateMatrix(-ViewCenter.x, -ViewCenter.y, -ViewCenter.z); m.Multiply(ViewRotation); return m; }
+            // A view given by its matrix keeps the point that the matrix takes to the view origin
+            // as the new view centre, and the rest of the matrix as its turn.
+            set
+            {
+                if (value == null) return;
+                var inv = value.GetInvertion();
+                ViewCenter = new gPoint(inv.A03, inv.A13, inv.A23);
+                var r = new Matrix(); r.TranslateMatrix(ViewCenter); r.Multiply(value);
+                _viewRotation = r;
+            }
         }
 
-        /// <summary>Draws the figures inside the box (view coordinates) into a width x height area of g.</summary>
+        /// <summary>Turns the view to look from eye towards target, world Z up, target at the view centre.</summary>
+        internal void LookAt(gPoint eye, gPoint target)
+        {
+            var z = new Vector(target, eye);
+            if (z.Length < 1e-12) return;
+            z.Normalize();
+            var x = new Vector(0, 0, 1).Cross(z);
+            // Looking straight down or up keeps the plan's X to the right.
+            if (x.Length < 1e-9) x = new Vector(1, 0, 0); else x.Normalize();
+            var y = z.Cross(x);
+            var r = new Matrix();
+            r.A00 = x.x; r.A01 = x.y; r.A02 = x.z;
+            r.A10 = y.x; r.A11 = y.y; r.A12 = y.z;
+            r.A20 = z.x; r.A21 = z.y; r.A22 = z.z;
+            _viewRotation = r;
+            ViewCenter = new gPoint(target);
+        }
+
+        /// <summary>
+        /// Draws the figures inside the box (view coordinates) into a width x height area of g,
+        /// the box centred and scaled to fit, through the stand-in's one drawing routine.
+        /// </summary>
         public void RenderToGraphics(Graphics g, Box box, int width, int height)
         {
             if (g == null || box == null || box.IsEmpty) return;
-            Matrix toView = World2ViewMatrix;
-            double w = Math.Max(box.Width, 1e-9), h = Math.Max(box.Height, 1e-9);
+            VectorDraw.Render.FigurePainter.Paint(new VectorDraw.Render.GdiCanvas(g), Entities, FitMatrix(box, width, height), false, Color.White);
+        }
+
+        /// <summary>World to the pixels of a width x height area that the view box (view coordinates) fits, centred.</summary>
+        internal Matrix FitMatrix(Box viewBox, double width, double height)
+        {
+            double w = Math.Max(viewBox.Width, 1e-9), h = Math.Max(viewBox.Height, 1e-9);
             double s = Math.Min(width / w, height / h);
-            foreach (var f in Entities)
-            {
-                if (!f.Visible || f.Deleted) continue;
-                var pts = f.GetDefinitionPoints().Select(p => toView.Transform(p))
-                    .Select(p => new PointF((float)((p.x - box.Left) * s), (float)(height - (p.y - box.Bottom) * s))).ToArray();
-                Color c = f.PenColor.IsForGround || f.PenColor.ByLayer || f.PenColor.ByBlock ? Color.Black : f.PenColor.SystemColor;
-                using (var pen = new Pen(c))
-                {
-                    if (pts.Length > 1) g.DrawLines(pen, pts);
-                    else if (pts.Length == 1) g.DrawRectangle(pen, pts[0].X, pts[0].Y, 1, 1);
-                }
-            }
+            var m = World2ViewMatrix;
+            m.TranslateMatrix(-viewBox.MidPoint.x, -viewBox.MidPoint.y, 0);
+            m.ScaleMatrix(s, -s, s);
+            m.TranslateMatrix(width / 2, height / 2, 0);
+            return m;
+        }
+
+        /// <summary>The box of drawing units (world) in view coordinates.</summary>
+        internal Box ToViewBox(Box worldBox)
+        {
+            var b = new Box(worldBox);
+            b.TransformBy(World2ViewMatrix);
+            return b;
         }
     }
 
