@@ -122,7 +122,7 @@ Public Class RadiatorSettings
     End Property
 
 #Region "Thermostatic Head"
-    Public Property ThermostaticHead As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property ThermostaticHead As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             ' CType passes through a slot holding Nothing. It throws if the slot holds an
             ' object that is not a PipeAccessoryModel.
@@ -138,7 +138,7 @@ Public Class RadiatorSettings
 #End Region
 
 #Region "Two Pipe System"
-    Public Property TwoPipeSystemValveKitFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemValveKitFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemValveKitFloorConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -163,7 +163,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemValveKitWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemValveKitWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemValveKitWallConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -178,7 +178,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemInletValveStraight As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemInletValveStraight As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemInletValveStraight.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -193,7 +193,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemInletValveAngle As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemInletValveAngle As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemInletValveAngle.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -208,7 +208,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemOutletValveStraight As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemOutletValveStraight As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemOutletValveStraight.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -223,7 +223,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemOutletValveAngle As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemOutletValveAngle As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemOutletValveAngle.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -238,7 +238,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemDoubleValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemDoubleValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemDoubleValveFloorConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -253,7 +253,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemDoubleValveWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemDoubleValveWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemDoubleValveWallConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -269,7 +269,7 @@ Public Class RadiatorSettings
     End Property
 
 
-    Public Property TwoPipeSystemBathroomValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemBathroomValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemBathroomValveFloorConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -284,7 +284,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property TwoPipeSystemBathroomValvewallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property TwoPipeSystemBathroomValvewallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._TwoPipeSystemBathroomValveWallConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -307,7 +307,7 @@ Public Class RadiatorSettings
     ''' They have no straight or angle inlet and outlet valves, only kits, double valves and
     ''' bathroom valves.
     ''' </summary>
-    Public Property SinglePipeSystemValveKitFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property SinglePipeSystemValveKitFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._SinglePipeSystemValveKitFloorConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -323,7 +323,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property SinglePipeSystemValveKitWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property SinglePipeSystemValveKitWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._SinglePipeSystemValveKitWallConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -338,7 +338,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property SinglePipeSystemDoubleValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property SinglePipeSystemDoubleValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._SinglePipeSystemDoubleValveFloorConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -353,7 +353,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property SinglePipeSystemDoubleValveWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property SinglePipeSystemDoubleValveWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._SinglePipeSystemDoubleValveWallConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -368,7 +368,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property SinglePipeSystemBathroomValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property SinglePipeSystemBathroomValveFloorConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._SinglePipeSystemBathroomValveFloorConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -383,7 +383,7 @@ Public Class RadiatorSettings
         End Get
     End Property
 
-    Public Property SinglePipeSystemBathroomValveWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
+    <System.ComponentModel.TypeConverter(GetType(ProjectPipeAccessoryConverter))> Public Property SinglePipeSystemBathroomValveWallConnection As VelmeMex.Piping.Products.PipeAccessoryModel
         Get
             Return CType(Me._SinglePipeSystemBathroomValveWallConnection.Obj, VelmeMex.Piping.Products.PipeAccessoryModel)
         End Get
@@ -405,4 +405,59 @@ Public Class RadiatorSettings
 #End Region
 
 
+End Class
+
+''' <summary>
+''' The fittings of the radiator settings are models of the project's pipe accessory tables. A
+''' property grid can only edit a value it can turn back from text, so this converter offers those
+''' models as the row's list (table name and size, as ToString gives it) and finds the chosen one
+''' again; an empty text clears the slot.
+''' </summary>
+Public Class ProjectPipeAccessoryConverter
+    Inherits System.ComponentModel.TypeConverter
+
+    Private Shared Function Models(context As System.ComponentModel.ITypeDescriptorContext) As List(Of PipeAccessoryModel)
+        Dim settings = TryCast(context?.Instance, RadiatorSettings)
+        Dim result As New List(Of PipeAccessoryModel)
+        If settings?.Project Is Nothing Then Return result
+        For Each table In settings.Project.PipeAccessories
+            result.AddRange(table.Models.OfType(Of PipeAccessoryModel))
+        Next
+        Return result
+    End Function
+
+    Private Shared Function Text(model As PipeAccessoryModel) As String
+        If model Is Nothing Then Return ""
+        Return If(model.PipeAccessoryTable Is Nothing, "", model.PipeAccessoryTable.Name & " ") & model.ToString()
+    End Function
+
+    Public Overrides Function GetStandardValuesSupported(context As System.ComponentModel.ITypeDescriptorContext) As Boolean
+        Return True
+    End Function
+
+    Public Overrides Function GetStandardValuesExclusive(context As System.ComponentModel.ITypeDescriptorContext) As Boolean
+        Return True
+    End Function
+
+    Public Overrides Function GetStandardValues(context As System.ComponentModel.ITypeDescriptorContext) As StandardValuesCollection
+        Dim values As New List(Of Object) From {Nothing}
+        values.AddRange(Models(context))
+        Return New StandardValuesCollection(values)
+    End Function
+
+    Public Overrides Function CanConvertFrom(context As System.ComponentModel.ITypeDescriptorContext, sourceType As Type) As Boolean
+        Return sourceType Is GetType(String) OrElse MyBase.CanConvertFrom(context, sourceType)
+    End Function
+
+    Public Overrides Function ConvertFrom(context As System.ComponentModel.ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
+        Dim s = TryCast(value, String)
+        If s Is Nothing Then Return MyBase.ConvertFrom(context, culture, value)
+        If s.Trim() = "" Then Return Nothing
+        Return Models(context).FirstOrDefault(Function(m) Text(m) = s)
+    End Function
+
+    Public Overrides Function ConvertTo(context As System.ComponentModel.ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+        If destinationType Is GetType(String) Then Return Text(TryCast(value, PipeAccessoryModel))
+        Return MyBase.ConvertTo(context, culture, value, destinationType)
+    End Function
 End Class
