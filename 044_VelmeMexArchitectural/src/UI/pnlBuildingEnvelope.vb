@@ -40,6 +40,9 @@ Public Class pnlBuildingEnvelope
         Controls.Add(_pnlProjectConstructionTypes)
         _Controls = New XControlList(Me, "Architectural\" & Name, False)
         _ActivePanel = _pnlProjectConstructionTypes : _ActivePanel.BringToFront()
+        ' The control lists were made without a language; the ribbon reads their strings before the
+        ' main form would localize the panel, so the panel takes the program's language here.
+        Localize(Applications.Application.Current.Language)
     End Sub
 
     ''' <summary>
