@@ -2,6 +2,8 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
 Imports VelmeMex.Architectural.Tests.Abbreviations
 Imports VelmeMex.Geometry
 Imports VelmeMex.Heating.Tests.Abbreviations
+Imports VelmeMex.Piping
+Imports VelmeMex.Piping.Elements
 
 ''' <summary>
 ''' The jobs that compute with the shipped template and libraries: the outside-air profile of the
@@ -47,6 +49,36 @@ Imports VelmeMex.Heating.Tests.Abbreviations
             Dim covering = r.ModelTable.Models.Cast(Of VelmeMex.Heating.Products.RadiatorModel).Where(Function(m) m.GetPn(r.thita_V) >= r.Qmin60)
             Assert.IsTrue(covering.Any)
             Assert.AreEqual(covering.Min(Function(m) m.GetPn(r.thita_V)), r.Model.GetPn(r.thita_V))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A click of the pump tool on a rigid pipe splits it at a new circulator, with the shipped
+    ''' union, ball valve and coupling on each side of the pump.
+    ''' </summary>
+    <TestMethod()> Public Sub PumpOnRigidPipe_GetsUnionValveAndCoupling()
+        Dim building = Architectural.Tests.Abbreviations.bld
+        Dim manifold = AddManifold(0, 0)
+        Dim radiator = AddRadiator(2, 2)
+        ClickDoublePipeTool()
+        Dim start = manifold.GetFirstUnconnectedSecondaryPortsPairedPoint
+        VelmeMex.Heating.Tests.Abbreviations.Click(start)
+        VelmeMex.Heating.Tests.Abbreviations.Click(start.Polar(Math.PI, 3))
+        VelmeMex.Heating.Tests.Abbreviations.Click(start.Polar(Math.PI, 3).Polar(Math.PI / 2, 3))
+        VelmeMex.Heating.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+        Dim pipe = building.GetPipes.OrderByDescending(Function(p) p.Polyline.Length).First
+        Assert.AreEqual(ConnectionPipe.PipeMaterials.Rigid, pipe.Material)
+        Dim pipeCount = building.GetPipes.Count
+
+        ClickTool("Pump")
+        VelmeMex.Heating.Tests.Abbreviations.Click(pipe.Polyline.GetLongestSegment().MidPoint)
+
+        Dim pump = building.Elements.OfType(Of Pump).Single
+        Assert.AreSame(pump, pipe.ToElement)
+        Assert.AreEqual(pipeCount + 1, building.GetPipes.Count)
+        Dim outPipe = building.GetPipes.Single(Function(p) p.FromElement Is pump)
+        For Each accessories In {pipe.OutletAccessories, outPipe.InletAccessories}
+            Assert.AreEqual("PipeUnions, BallValve, PipeFittings", String.Join(", ", accessories.Select(Function(a) a.Table.Function)))
         Next
     End Sub
 
