@@ -28,7 +28,7 @@ Namespace Products
     ''' </summary>
     Public Enum DimensionIndex
         LENGTH_LARGE = Units.Dimensions.mm
-        LENGTH_SHORT = Units.Dimensions.mm
+        LENGTH_SHORT = Units.Length.mm
         MASS = Units.Weight.kg
     End Enum
 
