@@ -44,6 +44,7 @@ Public Class frmProjectMain
         Dim ribbonTabs As List(Of RibbonTab) = New List(Of RibbonTab)()
         ' The drawing editor tab exists only while a debugger is attached.
         If Debugger.IsAttached Then ribbonTabs.Add(New RibbonTab("TabDrawingEditor", strings.LocalizedString("TabDrawingEditor"), GetType(Architectural.UI.pnlDrawings).Name))
+        ribbonTabs.Add(New RibbonTab("TabInspectionProtocol", strings.LocalizedString("TabInspectionProtocol"), GetType(Electrical.Installations.UI.pnlInspectionProtocol).Name))
         ribbonTabs.Add(New RibbonTab("TabReports", strings.LocalizedString("TabReports"), GetType(Electrical.UI.pnlProjectOutput).Name))
         ribbonTabs.Add(New RibbonTab("TabModel", strings.LocalizedString("TabBuildingModel"), GetType(Architectural.UI.pnlBuildingModel).Name))
         ' _Project must be an ElectricalProject and not Nothing. Otherwise the cast or the next
@@ -78,6 +79,8 @@ Public Class frmProjectMain
                 ctrl = New Electrical.UI.pnlDistribution(Project2)
             Case GetType(Electrical.UI.pnlProjectOutput).Name
                 ctrl = New Electrical.UI.pnlProjectOutput(Project2)
+            Case GetType(Electrical.Installations.UI.pnlInspectionProtocol).Name
+                ctrl = New Electrical.Installations.UI.pnlInspectionProtocol(Project2)
         End Select
         Return ctrl
     End Function

@@ -284,7 +284,8 @@ namespace Infragistics.Win.UltraWinTabControl
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
             base.OnSelectedIndexChanged(e);
-            if (_syncing) return;
+            // While the designer builds the control (BeginInit to EndInit) no tab change is raised.
+            if (_syncing || _initializing) return;
             MoveSharedControls();
             RaiseTabChanged();
         }

@@ -247,21 +247,21 @@ Public Class Document
   End Function
 
   ''' <summary>
-  ''' Loads the drawing file as a block (see LoadBlock) and inserts it (see CreateVDInsert). YScale
-  ''' and ZScale default to XScale. Nothing when the file cannot be read.
+  ''' Loads the drawing file as a block named BlockName (see LoadBlock) and inserts it scaled evenly
+  ''' (see CreateVDInsert); the model is the only layout. Nothing when the file cannot be read.
   ''' </summary>
   Public Function InsertBlock(FileName As String,
                               InsertionPoint As gPoint,
                               Optional Layer As String = "",
                               Optional Rotation As Double = 0,
                               Optional XScale As Double = 1,
-                              Optional YScale As Double? = Nothing,
-                              Optional ZScale As Double? = Nothing,
+                              Optional layoutName As String = "",
+                              Optional BlockName As String = "",
                               Optional Attributes As Dictionary(Of String, String) = Nothing,
                               Optional en As Boolean = True) As vdInsert
-    Dim block As vdBlock = LoadBlock(FileName, "")
+    Dim block As vdBlock = LoadBlock(FileName, BlockName)
     If block Is Nothing Then Return Nothing
-    Return CreateVDInsert(en, block, InsertionPoint, Layer, Rotation, XScale, If(YScale, XScale), If(ZScale, XScale), Attributes)
+    Return CreateVDInsert(en, block, InsertionPoint, Layer, Rotation, XScale, XScale, XScale, Attributes)
   End Function
 
   ''' <summary>

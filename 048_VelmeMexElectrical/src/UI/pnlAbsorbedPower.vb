@@ -250,15 +250,22 @@ Public Class pnlAbsorbedPower
                 ' column.
                 GridLoadKinds.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.VisibleRows, True)
                 GridCircuitsPerKind.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.VisibleRows, True)
-            Case "toolpdf"
+            Case "toolpdf", "distribution-pdf"
                 Dim Doc = New Document("", Template.Reports("", Nothing), "VelmeMex", "", "", DateTime.Now, "", True)
                 ' Print restriction and watermark follow the current license.
                 Doc.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
                 Doc.IsWatermarked = License.Instance.Restrictions.WatermarkedReports
 
-                ' The report holds only the transformer sizing section, and its title becomes the
-                ' document title and the file name.
-                Doc.Sections.Add(New TransformerSizing(Doc, ActiveProject))
+                ' The report holds only the sizing section of the active supply category (transformer,
+                ' generator or UPS), and its title becomes the document title and the file name.
+                Select Case ActiveSupplyCategory
+                    Case LoadCriticality.LoadCriticalities.Essential_Loads
+                        Doc.Sections.Add(New DGSizing(Doc, ActiveProject))
+                    Case LoadCriticality.LoadCriticalities.Critical_Loads
+                        Doc.Sections.Add(New UPSSizing(Doc, ActiveProject))
+                    Case Else
+                        Doc.Sections.Add(New TransformerSizing(Doc, ActiveProject))
+                End Select
                 Doc.Title = Doc.Sections(0).Title
                 Doc.Sections(0).ForceEvenPageCount = False
                 Dim result As String

@@ -430,12 +430,6 @@ Namespace UI
             EnableDisableTools()
         End Sub
 
-        Private Sub GridCircuits_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles GridCircuits.InitializeLayout
-            ' Both bands exist once the datasource is bound; the layout is set up then.
-            If e.Layout.Bands.Count < 2 OrElse ActivePinakas Is Nothing Then Return
-            InitiateGridCircuits(e.Layout)
-        End Sub
-
         Private Sub pnlCircuits_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
             If Visible AndAlso ActivePinakas IsNot Nothing Then
                 UpdateControls()

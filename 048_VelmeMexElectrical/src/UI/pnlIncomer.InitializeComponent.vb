@@ -262,6 +262,8 @@ Partial Class pnlIncomer
         Me.LabelSingleLineNo = New System.Windows.Forms.Label()
         Me.LabelLineNo = New System.Windows.Forms.Label()
         Me.TextSingleLineNoByUser = New System.Windows.Forms.TextBox()
+        CType(Me.UltraTabControlTop, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.UltraTabControlBottom, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         Me.UltraTabControlBottom.Name = "UltraTabControlBottom"
         Me.UltraTabSharedControlsPage1.Name = "UltraTabSharedControlsPage1"
@@ -1283,6 +1285,8 @@ Partial Class pnlIncomer
         Me.Controls.Add(Me.UltraTabControlTop)
         Me.Name = "pnlIncomer"
         Me.Size = New System.Drawing.Size(980, 760)
+        CType(Me.UltraTabControlTop, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.UltraTabControlBottom, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
     End Sub
 
