@@ -147,6 +147,11 @@ Partial Public Class pnlNodeData
                 _xGridPVStrings.Datasource = New ExtendedList(Of PVString)
             End If
 
+            ' A board shows the materials of its incomer in the picture strip, where the material
+            ' tools find the active one, so the strip is filled before the tools are set.
+            If ActivePinakas IsNot Nothing AndAlso ActiveBattery Is Nothing AndAlso ActivePVString Is Nothing AndAlso _pnlDistribution.ActiveSource Is Nothing Then
+                _pnlDistribution.UpdateBusbarElementPhotos(ActivePinakas.IncomerCircuit)
+            End If
             EnableDisableControls()
             EnableDisableTools()
 
@@ -156,6 +161,8 @@ Partial Public Class pnlNodeData
                 UpdatePVStringDrawingAndPicture(ActivePVString)
             ElseIf _pnlDistribution.ActiveSource IsNot Nothing Then
                 UpdateSourceDrawingAndPicture(_pnlDistribution.ActiveSource)
+            ElseIf ActivePinakas IsNot Nothing Then
+                _pnlDistribution.UpdateCircuitDrawing(ActivePinakas.IncomerCircuit)
             End If
         Finally
             _lChangeByCode = False
