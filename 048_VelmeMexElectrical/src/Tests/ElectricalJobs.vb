@@ -74,6 +74,64 @@ Namespace Tests
             Assert.AreEqual(-1.0, device.TrippingTime(10).A)
         End Sub
 
+
+        ''' <summary>The distribution panel of the program's window, with the project's first board selected.</summary>
+        Private Shared Function DistributionWithBoard(ByRef board As Pinakas) As UI.pnlDistribution
+            Dim main = VelmeMex.Tests.TestBed.Current.mainForm
+            main.SetPanel(GetType(UI.pnlDistribution).Name).Wait()
+            Dim dist = main.GetPanel(Of UI.pnlDistribution)()
+            board = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject).PPCNode.GetSubPinakesRecursive()(0)
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(board, dist.MyTree.Nodes)
+            Return dist
+        End Function
+
+        ''' <summary>Chooses a view of the board as its checked ribbon option does.</summary>
+        Private Shared Sub ShowView(dist As UI.pnlDistribution, key As String)
+            For Each t In dist.ToolSet.Ribbon.Tabs
+                For Each g In t.Groups
+                    For Each o In g.Tools.OfType(Of VelmeMex.WindowsForms.Toolsets.OptionButton)().Where(Function(x) x.OptionGroup = "DistributionViewMode")
+                        o.Checked = (o.Key = key)
+                    Next
+                Next
+            Next
+            dist.SetView()
+        End Sub
+
+        <TestMethod()> Public Sub CircuitsViewShowsTheBoardWithItsCircuitColumns()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            ' The board's own busbars, not the empty group the view starts with.
+            Assert.AreSame(board.MainBusbar, CType(grid.Rows(0).ListObject, UI.CircuitGroupRow).BusBar)
+            ' The circuits band holds the property-path columns, laid out for a board that is not internal.
+            Assert.IsFalse(grid.DisplayLayout.Bands(1).Columns("Circuit.Cable.Dumax").Hidden)
+        End Sub
+
+        <TestMethod()> Public Sub IncomerViewOpens()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ' The view the incomer option shows (its drawing needs the single-line blocks).
+            Dim incomer As New UI.pnlIncomer(dist)
+            Assert.AreSame(incomer.tabIncomer.Tab, incomer.UltraTabControlBottom.SelectedTab)
+        End Sub
+
+        <TestMethod()> Public Sub BoardMaterialIsActiveForTheMaterialTools()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewPanels")
+            Assert.AreSame(board.IncomerCircuit.Materials(0), dist.ActiveMaterial)
+            Assert.IsTrue(CType(dist.ActiveInterface, UI.pnlNodeData).ToolSet.GetTool("AddMaterial").Enabled)
+        End Sub
+
+        <TestMethod()> Public Sub InspectionProtocolOpensWithItsMeasurementForm()
+            Dim panel = VelmeMex.Tests.TestBed.Current.mainForm.SetPanel(GetType(Installations.UI.pnlInspectionProtocol).Name).Result
+            Assert.IsInstanceOfType(panel, GetType(Installations.UI.pnlInspectionProtocol))
+            Using frm As New Instruments.UI.frmInstrumentMeasurement("", "")
+                Assert.IsNull(frm.Measurement)
+            End Using
+        End Sub
     End Class
 
 End Namespace

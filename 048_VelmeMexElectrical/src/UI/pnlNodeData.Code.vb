@@ -161,8 +161,6 @@ Partial Public Class pnlNodeData
                 UpdatePVStringDrawingAndPicture(ActivePVString)
             ElseIf _pnlDistribution.ActiveSource IsNot Nothing Then
                 UpdateSourceDrawingAndPicture(_pnlDistribution.ActiveSource)
-            ElseIf ActivePinakas IsNot Nothing Then
-                _pnlDistribution.UpdateCircuitDrawing(ActivePinakas.IncomerCircuit)
             End If
         Finally
             _lChangeByCode = False
