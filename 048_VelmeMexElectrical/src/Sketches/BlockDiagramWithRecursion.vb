@@ -138,7 +138,7 @@ Public Class BlockDiagramWithRecursion
             s &= ".dwg"
         End If
 
-        Return Application.Current.GetFile($"blocks\ElectricalSingleline\{s}")
+        Return Application.Current.GetFile(System.IO.Path.Combine("Blocks", "ElectricalSingleline", s))
     End Function
 
     ''' <summary>

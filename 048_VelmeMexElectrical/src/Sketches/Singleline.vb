@@ -1875,7 +1875,7 @@ Public Class Singleline
         Dim res As String = filename
         ' ".dwg" is appended unless the name already ends with it, in any case.
         If Not res.ToLowerInvariant.EndsWith(".dwg") Then res &= ".dwg"
-        Return Application.Current.GetFile(String.Format("blocks\ElectricalSingleline\{0}", res))
+        Return Application.Current.GetFile(System.IO.Path.Combine("Blocks", "ElectricalSingleline", res))
     End Function
     Private ReadOnly Property ShowMCBTrippingCurveLetter As Boolean
         Get
