@@ -1566,8 +1566,8 @@ Namespace Elements
             ' status returns both points regardless.
             If status <> ConnectionPoint.Status.Free OrElse SupplyPipe Is Nothing Then
                 If SupplyConnectionPoint IsNot Nothing Then
-                    supplyPoint = New ConnectionPoint(SupplyConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HeatingWaterSupply,
-                        Piping.Products.ModelConnection.Directions.Up, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
+                    supplyPoint = New ConnectionPoint(SupplyConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HotInputSupply,
+                        Piping.Products.ModelConnection.Directions.Directional_Up, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
                 End If
             End If
 
@@ -1575,8 +1575,8 @@ Namespace Elements
             Dim returnPoint As ConnectionPoint = Nothing
             If status <> ConnectionPoint.Status.Free OrElse ReturnPipe Is Nothing Then
                 If ReturnConnectionPoint IsNot Nothing Then
-                    returnPoint = New ConnectionPoint(ReturnConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HeatingWaterReturn,
-                        Piping.Products.ModelConnection.Directions.Down, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
+                    returnPoint = New ConnectionPoint(ReturnConnectionPoint, Me, Piping.Elements.PipeRunningFluid.HotOutputReturn,
+                        Piping.Products.ModelConnection.Directions.Directional_Down, Nothing, Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter) With {.Z = Elevation}
                 End If
             End If
 
@@ -2185,8 +2185,8 @@ Namespace Elements
                 Dim lineF As New Line(fP, tP)
                 lineF.AddZ(Floor.Elevation)
 
-                fromConnectionPort = New Piping.Products.ConnectionPort(lineF, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Up,
-                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HeatingWaterSupply,
+                fromConnectionPort = New Piping.Products.ConnectionPort(lineF, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Directional_Up,
+                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HotInputSupply,
                                                                                 System.Drawing.Color.Red, "", Nothing, Nothing, 0.08)
 
                 _PipeLinks.Add(New PipeLink(Me, fromConnectionPort, Nothing, SupplyPipe, Nothing))
@@ -2199,8 +2199,8 @@ Namespace Elements
                 Dim lineT As New Line(fP, tP)
                 lineT.AddZ(Floor.Elevation)
 
-                toConnectionPort = New Piping.Products.ConnectionPort(lineT, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Down,
-                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HeatingWaterReturn,
+                toConnectionPort = New Piping.Products.ConnectionPort(lineT, PipeRoute.Model.Port1, Piping.Products.ModelConnection.Directions.Directional_Down,
+                                                                                Piping.Products.ConnectionPort.ConnectionTypes.FlowMeter, Piping.Elements.PipeRunningFluid.HotOutputReturn,
                                                                                 System.Drawing.Color.Blue, "", fromConnectionPort, Nothing, 0.08)
 
                 ' _PipeLinks.FirstItem is the supply link added just above, and the return link is

@@ -32,8 +32,6 @@ Public Enum PipeRunningFluid
    Gas = 110
    Heating = 111
    Hot = 112
-   HotInputSupply = 113
-   HotOutputReturn = 114
    Hot_Gas = 118
    H_IN = 119
    H_OUT = 120
@@ -52,6 +50,10 @@ Public Enum PipeRunningFluid
    VENTILATION_Collecting_Air = 136
    VENTILATION_Supply_Air = 137
    Water = 139
+   ' An underfloor circuit names the water it gives back HotOutputReturn and the water it takes
+   ' in HotInputSupply: the heating return and supply.
+   HotOutputReturn = HeatingWaterReturn
+   HotInputSupply = HeatingWaterSupply
    ' The heating tools name the supply (red) and return (blue) water Warm/HotWater/Supply and
    ' Cold/ColdWater/Return: those names stand for HeatingWaterSupply and HeatingWaterReturn.
    ' They come last and in this order, so that a value's name (ToString) stays HeatingWaterSupply

@@ -1475,6 +1475,9 @@ Public Class ModelConnection
         Directional
         DirectionX
         DirectionY
+        ' An underfloor circuit's supply point faces up and its return point down.
+        Directional_Up
+        Directional_Down
     End Enum
 
     ''' <summary>
