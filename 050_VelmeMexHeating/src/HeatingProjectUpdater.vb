@@ -408,7 +408,7 @@ Public Class HeatingProjectUpdater
                 Dim UFC As UnderfloorCircuit = CType(elem, UnderfloorCircuit)
                 If UFC.PipeRoute Is Nothing Then
                     Dim newRoute As New Elements.PipeRoute(HeatProj, Elements.PipeRoute.RouteTypes.UnderfloorCircuit, UFC.Name, HeatProj.FloorHeatingSettings.DefaultSystem.TubeModel, 5.0)
-                    newRoute.ModelSizing = Sizing.ByUser
+                    newRoute.ModelSizing = Sizing.Table
                     UFC.PipeRoute = newRoute
                     ' The new route is also registered in the project's route list, not only
                     ' on the circuit.

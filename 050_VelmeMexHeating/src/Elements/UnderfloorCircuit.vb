@@ -116,7 +116,7 @@ Namespace Elements
             ' This runs after UpdateGeometry because Area reads the built geometry and
             ' ConnectionPipeLength needs Floor.
             CalculateHeatOutput()
-            pipeRoute.ModelSizing = Piping.Elements.Sizing.ByUser
+            pipeRoute.ModelSizing = Piping.Elements.Sizing.QQ_Sizing
         End Sub
 
 #End Region

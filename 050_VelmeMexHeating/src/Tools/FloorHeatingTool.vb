@@ -2109,7 +2109,7 @@ Public Class FloorHeatingTool
         ' The route takes the number part of the circuit name, so circuit and route numbers match.
         Dim PipeRouteName As String = String.Format("UF{0}", labler.GetNumberPartOfName(Name))
         Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit, PipeRouteName, DefaultSystem.TubeModel)
-        Pipeline.ModelSizing = Piping.Elements.Sizing.ByUser
+        Pipeline.ModelSizing = Piping.Elements.Sizing.ID
         ' Route and circuit are added in the same command, so one undo removes both.
         c.Add(Undo.UndoableChange.AddToList(Pipeline, CType(_Project.PipeRoutes, IList)))
 
@@ -2182,7 +2182,7 @@ Public Class FloorHeatingTool
         Dim Name As String = labler.GetNewName(GetType(Elements.UnderfloorCircuit))
         Dim PipeRouteName As String = "UF" & labler.GetNumberPartOfName(Name)
         Dim Pipeline = New Elements.PipeRoute(_Project, Piping.Elements.PipeRoute.RouteTypes.UnderFloorCircuit, PipeRouteName, DefaultSystem.TubeModel)
-        Pipeline.ModelSizing = Piping.Elements.Sizing.ByUser
+        Pipeline.ModelSizing = Piping.Elements.Sizing.ID
         c.Add(Undo.UndoableChange.AddToList(Pipeline, CType(_Project.PipeRoutes, IList)))
 
         Dim Room As Room = _Project.GetRoom(_Room)

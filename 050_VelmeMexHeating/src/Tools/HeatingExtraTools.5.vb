@@ -438,7 +438,7 @@ Namespace Tools
 				Dim NewName = uc.Name.Replace("UFH", "UF")
 
 				Dim pr As Heating.Elements.PipeRoute = New Heating.Elements.PipeRoute(_project, Piping.Elements.PipeRoute.RouteTypes.UnderfloorCircuit, NewName, uc.FloorHeatingSystem.TubeModel, 5.0)
-				pr.ModelSizing = Piping.Elements.Sizing.ByUser
+				pr.ModelSizing = Piping.Elements.Sizing.Nominal
 				changes.Add(UndoableChange.AddToList(pr, _project.PipeRoutes, Nothing, "", -1))
 				' The circuit is pointed at its new route through an undoable property change, so
 				' undo restores the old route reference.
