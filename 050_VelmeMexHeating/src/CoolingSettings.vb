@@ -58,6 +58,12 @@ Public Class CoolingSettings
         Air_water
         All_water
         Split_Units
+        ' The zone's cooling code names systems 2 to 4 after their terminal units (pnlFlat's
+        ' buttons: fan coils with pre-conditioned air; floor cooling with a dehumidifier; split
+        ' units, whose fans circulate room air and bring in no outdoor air).
+        FanCoil_with_FreshAir = Air_water
+        HydronicRadiator_with_FreshAir = All_water
+        CircularFan = Split_Units
     End Enum
 
     Public Enum ProjectZoneLoads

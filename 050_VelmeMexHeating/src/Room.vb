@@ -1197,7 +1197,7 @@ Public Class Room
             ' When the room's flat is not in Project.Flats, flatSystem is Nothing and the
             ' comparison yields Nothing. If treats that as False, so outdoor-air loads are
             ' included.
-            If (flatSystem = CInt(CoolingSettings.ZoneSystem.Split_Units)) Then
+            If (flatSystem = CInt(CoolingSettings.ZoneSystem.CircularFan)) Then
                 Return Me.RSH + Me.RLH
             Else
                 Return Me.RSH + Me.RLH + Me.OASH + Me.OALH
@@ -1213,7 +1213,7 @@ Public Class Room
             Dim flatSystem = f?.SystemNo
             ' For the CircularFan zone system only the room load counts; any other system, or
             ' a room with no flat, adds the outdoor-air load.
-            If (flatSystem = CInt(CoolingSettings.ZoneSystem.Split_Units)) Then
+            If (flatSystem = CInt(CoolingSettings.ZoneSystem.CircularFan)) Then
                 Return Me.RSH
             Else
                 Return Me.RSH + Me.OASH

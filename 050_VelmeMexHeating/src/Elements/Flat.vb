@@ -41,8 +41,8 @@ Namespace Elements
         Public ReadOnly Property ZoneHasPsychrometry() As Boolean
             Get
                 Select Case SystemNo
-                    Case CoolingSettings.ZoneSystem.Air_water,
-                            CoolingSettings.ZoneSystem.All_Air
+                    Case CoolingSettings.ZoneSystem.FanCoil_with_FreshAir,
+                            CoolingSettings.ZoneSystem.HydronicRadiator_with_FreshAir
 
                         Return True
 
