@@ -712,7 +712,7 @@ Public Class EN12831
 
     End Function
 
-    Public Shared Function GetUEquivCalculationExplanation(surface As Surface, language As String, Optional juxtaposeWithOldValue As Boolean = False) As String
+    Public Shared Function GetUEquivCalculationExplanation(surface As Surface, language As String, Optional juxtaposeWithOldValue As Boolean = False, Optional withFormulas As Boolean = True) As String
 
         Dim sb_as As New Global.System.Text.StringBuilder
 
@@ -730,7 +730,8 @@ Public Class EN12831
             ' Guards the division in the B' line against a zero exposed perimeter. In that case
             ' the B' lines are left out.
             If surface.ExposedPerimeter > 0 Then
-                sb_as.AppendLine($"B' = Ag / (0.5 · P) = {(surface.Area / (0.5 * surface.ExposedPerimeter)).ToString("N2")} m")
+                ' Without formulas the line gives B' by its value alone.
+                sb_as.AppendLine($"B' = {If(withFormulas, "Ag / (0.5 · P) = ", "")}{(surface.Area / (0.5 * surface.ExposedPerimeter)).ToString("N2")} m")
                 sb_as.AppendLine($"Ag ({L("area", "επιφάνεια")}) = {surface.Area.ToString("N2")} m²")
                 sb_as.AppendLine($"P ({L("exposed perimeter", "εκτεθειμένη περίμετρος")}) = {surface.ExposedPerimeter.ToString("N2")} m")
             End If

@@ -57,7 +57,7 @@ Namespace Calculations
 
     Private Sub AddGroundInfo()
       Dim uequiv As Decimal = EN12831.GetUEquiv(s)
-      info.Add(EN12831.GetUEquivCalculationExplanation(s, Application.Current.Language))
+      info.Add(EN12831.GetUEquivCalculationExplanation(s, Application.Current.Language, withFormulas:=False))
     End Sub
 
   End Class
