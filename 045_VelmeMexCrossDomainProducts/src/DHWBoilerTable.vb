@@ -148,6 +148,8 @@ Public Class DHWBoilerTable : Inherits ModelTable : Implements IModelWithConnect
     Enum DHWBoilerTypes As Integer
         SingleCoil = 1
         DoubleCoil = 2
+        ''' <summary>The tank with an upper and a lower coil, whose upper-coil values the heat emitter tool lists.</summary>
+        DHWBoiler_Tank = DoubleCoil
     End Enum
 
 End Class

@@ -798,7 +798,7 @@ Namespace Tools
 						Dim table = dhwb.ModelTable
 						' Tank-type boilers also list the UPPER_* values; other boiler types list
 						' only the LOWER_* ones.
-						Dim isBollerTank As Boolean = table.DHWBoilerType = CrossDomain.Products.DHWBoilerTable.DHWBoilerTypes.DoubleCoil
+						Dim isBollerTank As Boolean = table.DHWBoilerType = CrossDomain.Products.DHWBoilerTable.DHWBoilerTypes.DHWBoiler_Tank
 						If isBollerTank Then
 							proGrid.AddProperties({"Name", "Flat", "PipeRouteName", "GwMode", "G", "Dt", "Efficiency", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "m", "Thita_V", "Thita_R", "CW_T", "HW_T", "UPPER_Q", "UPPER_AREA", "UPPER_G", "UPPER_Dp", "UPPER_PORT", "LOWER_Q", "LOWER_AREA", "LOWER_G", "LOWER_Dp", "LOWER_PORT", "Point", "Elevation", "Angle", "LegendVisible",
 							                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories", "OutletAccessories"})
