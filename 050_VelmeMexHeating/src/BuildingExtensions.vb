@@ -20,7 +20,16 @@ Public Module BuildingExtensions
 
     <System.Runtime.CompilerServices.Extension>
     Function GetRiserPipesTabulated(building As Building) As String
-        Return New TSystem.Text.Table(Of ConnectionPipe)(GetRiserPipes(building), "Name", "HeightSpan").Stringify()
+        Return GetRiserPipes(building).Tabulate({"Name", "HeightSpan"}, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' The items as a text table, one column per named property (every public property when no
+    ''' names are given), laid out with the options (the default ones when Nothing).
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
+    Function Tabulate(Of T)(items As IEnumerable(Of T), propertyNames As String(), options As StringTabulationOptions) As String
+        Return New Table(Of T)(items, propertyNames).Stringify(options)
     End Function
 
     Function DebugStringWithHeightSpans(pipes As IEnumerable(Of ConnectionPipe)) As String
