@@ -127,6 +127,14 @@ Public MustInherit Class Model
     End Sub
 
     ''' <summary>
+    ''' The model's 3-D figures in the given render mode, sized in the length unit. A kind of model
+    ''' with a 3-D shape overrides it; the base model has no figures.
+    ''' </summary>
+    Public Overridable Function GetModel3DFigures(doc As VectorDraw.Professional.vdObjects.vdDocument, penColor As Drawing.Color, LenUnit As Integer, RenderMode As Drawings.ViewTypes3D) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Return New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+    End Function
+
+    ''' <summary>
     ''' Lists and editors show a model by its name.
     ''' </summary>
     Public Overrides Function ToString() As String

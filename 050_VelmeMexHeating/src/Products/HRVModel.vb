@@ -406,7 +406,7 @@ Public Class HRVModel
 		Return models2d
 	End Function
 
-	Public Overloads Function GetModel3DFigures(ByVal doc As vdDocument, ByVal penColor As Color, ByVal LenUnit As Integer, ByVal RenderMode As Drawings.ViewTypes3D) As List(Of vdFigure)
+	Public Overrides Function GetModel3DFigures(ByVal doc As vdDocument, ByVal penColor As Color, ByVal LenUnit As Integer, ByVal RenderMode As Drawings.ViewTypes3D) As List(Of vdFigure)
 		' Callers without their own settings get curve resolution 20 and the assembly view.
 		Return GetModel3DFigures(doc, penColor, LenUnit, RenderMode, 20, True)
 	End Function
