@@ -67,6 +67,9 @@ Partial Public Class PropertiesGrid
 	    ButtonEditor = EditorButton
 	    ''' <summary>A radiator's type, picked from the list of its enumeration's values.</summary>
 	    Radiator = EnumComboBox
+	    ''' <summary>A cell the user clicks to open the editor of the value (a list of accessories, a collection), as Button.</summary>
+	    Link = Button
+	    CollectionEditor = Button
 	End Enum
 
 	''' <summary>

@@ -364,7 +364,7 @@ Namespace Tools
 
                 With proGrid.Properties("InletAccessoriesPort_a1")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Button
+                    .EditorType = EditorTypes.Link
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     ' Table and Model sub-rows are added only when the port already has
                     ' accessories to show.
@@ -375,7 +375,7 @@ Namespace Tools
 
                 With proGrid.Properties("OutletAccessoriesPort_a2")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Button
+                    .EditorType = EditorTypes.Link
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     If bf.OutletAccessoriesPort_a2.Count > 0 Then
                         .AddSubProperties({"Table", "Model"}, False)
@@ -384,7 +384,7 @@ Namespace Tools
 
                 With proGrid.Properties("OutletAccessoriesPort_b1")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Button
+                    .EditorType = EditorTypes.Link
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     If bf.OutletAccessoriesPort_b1.Count > 0 Then
                         .AddSubProperties({"Table", "Model"}, False)
@@ -393,7 +393,7 @@ Namespace Tools
 
                 With proGrid.Properties("InletAccessoriesPort_b2")
                     .Category = "Cat_Accessories"
-                    .EditorType = EditorTypes.Button
+                    .EditorType = EditorTypes.Link
                     .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                     If bf.InletAccessoriesPort_b2.Count > 0 Then
                         .AddSubProperties({"Table", "Model"}, False)
@@ -404,7 +404,7 @@ Namespace Tools
                     If bf.OutletAccessoriesPort_b3.Count > 0 Then
                         With proGrid.Properties("OutletAccessoriesPort_b3")
                             .Category = "Cat_Accessories"
-                            .EditorType = EditorTypes.Button
+                            .EditorType = EditorTypes.Link
                             .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                             .AddSubProperties({"Table", "Model"}, False)
                         End With
@@ -412,7 +412,7 @@ Namespace Tools
                     If bf.InletAccessoriesPort_b4.Count > 0 Then
                         With proGrid.Properties("InletAccessoriesPort_b4")
                             .Category = "Cat_Accessories"
-                            .EditorType = EditorTypes.Button
+                            .EditorType = EditorTypes.Link
                             .ButtonImage = Utils.GetImage("Products/ballvalve16.png")
                             .AddSubProperties({"Table", "Model"}, False)
                         End With

@@ -928,7 +928,7 @@ Namespace Tools
 				'Inlet Accessories
 				With proGrid.Properties("InletAccessories")
 					.Category = "Cat_Accessories"
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Button
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CollectionEditor
 					.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
 					' Table and Model sub-rows are added only when the list has entries.
 					If hel.InletAccessories.Count > 0 Then
@@ -938,7 +938,7 @@ Namespace Tools
 				'Outlet Accessories
 				With proGrid.Properties("OutletAccessories")
 					.Category = "Cat_Accessories"
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Button
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CollectionEditor
 					.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
 					If hel.OutletAccessories.Count > 0 Then
 						.AddSubProperties({"Table", "Model"}, False, False)
