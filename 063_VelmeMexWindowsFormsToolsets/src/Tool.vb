@@ -114,6 +114,9 @@ Public MustInherit Class Tool
         Regular = Normal
         Medium = Normal
         Small_16 = Normal
+        ''' <summary>A 32-pixel image with its caption below: drawn Large.</summary>
+        LargeWithText = Large
+        Big32 = Large
     End Enum
 
     Protected _Size As ToolSize

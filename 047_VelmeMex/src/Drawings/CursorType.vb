@@ -221,6 +221,8 @@ Public Enum CursorType
     LittleSquareCursor = OverGrip
     CloseEnough = Magnet
     TrimExtendPipe = Pencil
+    ''' <summary>The heat emitter tool's cursor while it places an emitter: the Add cursor.</summary>
+    InsertHeatEmitter = Add
 End Enum
 
 End Namespace

@@ -71,7 +71,7 @@ Namespace Tools
 		Private ReadOnly _StatusLabel As System.Windows.Forms.Label
 		Private ReadOnly _Tooltip As Architectural.UI.Tooltip
 		
-		Private ReadOnly _MouseCursor As CursorType = CursorType.Add
+		Private ReadOnly _MouseCursor As CursorType = CursorType.InsertHeatEmitter
 		
 		Private _ContextMenu As ContextMenuStrip
 		Private _CMArrow As ToolStripMenuItem
@@ -274,7 +274,7 @@ Namespace Tools
 			Dim imageKey As String = ("Heating\radiator_32_settings.png")
 			Dim ToolKey As String = "RadiatorParameters"
 			Dim ColorsButton As New Button(ToolKey, MyStrings("Tool_Radiator" & "Parameters"), MyStrings("Tool_Radiator" & "Parameters"),
-				                          imageKey, imageKey, WindowsForms.Toolsets.Tool.ToolSize.Large, "")
+				                          imageKey, imageKey, WindowsForms.Toolsets.Tool.ToolSize.LargeWithText, "")
 			ColorsButton.Visible = (Me.Type = HeatEmitterTool.ElementType.Radiator)
 			
 			imageKey = "Architectural\wall_elevation_16.png"
@@ -345,7 +345,7 @@ Namespace Tools
 		End Sub
 		
 		Public Sub Reset() Implements ITool.Reset
-			SetCursor(CursorType.Add)
+			SetCursor(CursorType.InsertHeatEmitter)
 		End Sub
 		
 		''' <summary>

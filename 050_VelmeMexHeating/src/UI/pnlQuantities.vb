@@ -184,10 +184,10 @@ Namespace UI
       ' brief default of _IsBrief.
       groupQuantities.AddTool(New Toolsets.OptionButton("ViewBOQ", _Controls.GetString("ToolBOQ"), _Controls.GetString("ToolTipBOQ"),
                                 "Common\table_sum.png", "Common\table_sum32.png",
-                                 "DistributionViewMode", Toolsets.Tool.ToolSize.Large, "", Nothing, True))
+                                 "DistributionViewMode", Toolsets.Tool.ToolSize.Big32, "", Nothing, True))
       groupQuantities.AddTool(New Toolsets.OptionButton("ViewLOM", _Controls.GetString("ToolLOM"), _Controls.GetString("ToolTipLOM"),
                                 "Common\table_plain.png", "Common\table_plain32.png",
-                                 "DistributionViewMode", Toolsets.Tool.ToolSize.Large, "", Nothing, False))
+                                 "DistributionViewMode", Toolsets.Tool.ToolSize.Big32, "", Nothing, False))
       Dim retVal As Toolsets.Toolset = Toolsets.Toolset.GetToolset("TabQuantities", _Controls.GetString("Quantities"),
                                          New List(Of Toolsets.RibbonGroup) From {
                                           groupQuantities,
