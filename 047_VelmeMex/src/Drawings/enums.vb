@@ -35,6 +35,8 @@ Public Enum ViewTypes3D
     Axonometric3D = Render
     ''' <summary>Seen in perspective from an eye point.</summary>
     Perspective = 9
+    ''' <summary>The view the user turns freely around the model: a perspective view.</summary>
+    Dynamics_3D_View = Perspective
     ''' <summary>Parallel projection at equal angles to the three axes.</summary>
     Isometric = 10
     ''' <summary>Solid faces, coloured.</summary>

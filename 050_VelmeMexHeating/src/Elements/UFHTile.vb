@@ -562,7 +562,7 @@ Namespace Elements
         Public Function GetPerimeterFigures3D(ByVal Document As Document, ByVal elevation As Double,
                                               ByVal selected As Boolean) As List(Of vdFigure)
 
-            Dim viewType3D As ViewTypes3D = ViewTypes3D.Perspective
+            Dim viewType3D As ViewTypes3D = ViewTypes3D.Dynamics_3D_View
             If Slab IsNot Nothing Then viewType3D = Slab.Project.Building.ViewSettings.ViewType3D
             Dim cont As New List(Of vdFigure)
 
@@ -575,7 +575,7 @@ Namespace Elements
 
         Public Function GetFigures3D(ByVal Document As Document, ByVal elevation As Double, ByVal selected As Boolean) As List(Of vdFigure)
             'In cases that the View type is Top or section cases do not draw 3d figures because section elements do not consider z location
-            Dim viewType3D As ViewTypes3D = ViewTypes3D.Perspective
+            Dim viewType3D As ViewTypes3D = ViewTypes3D.Dynamics_3D_View
             If Slab IsNot Nothing Then viewType3D = Slab.Project.Building.ViewSettings.ViewType3D
 
             Dim cont As New List(Of vdFigure)
