@@ -91,6 +91,8 @@ Public MustInherit Class Tool
         PopupMenu = 2
         ''' <summary>A button that shows or hides something each time it is clicked.</summary>
         VisibleToggle = Button
+        ''' <summary>A button shown with its large image: a Button, its size given apart.</summary>
+        LargeButtonTool = Button
     End Enum
 
     Public Enum ToolSize
@@ -114,6 +116,7 @@ Public MustInherit Class Tool
         Regular = Normal
         Medium = Normal
         Small_16 = Normal
+        ButtonWithText = Normal
         ''' <summary>A 32-pixel image with its caption below: drawn Large.</summary>
         LargeWithText = Large
         Big32 = Large

@@ -57,16 +57,16 @@ Namespace Libraries.UI
 
                         Dim tool As WindowsForms.Toolsets.Tool
 
-                        tool = group.AddTool("AddFSystem", Strings("Tool_AddFSystem"), Strings("Tooltip_AddFSystem"), WindowsForms.Toolsets.Tool.ToolType.Button, "Heating\floor_heating_add_32.png", "Heating\floor_heating_add_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
-                        tool = group.AddTool("CopyFSystem", Strings("Tool_Copy"), Strings("Tool_Copy"), WindowsForms.Toolsets.Tool.ToolType.Button, "Heating\floor_heating_copy_32.png", "Heating\floor_heating_copy_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
-                        tool = group.AddTool("RemoveFSystem", Strings("Tool_RemoveFSystem"), Strings("Tooltip_RemoveFSystem"), WindowsForms.Toolsets.Tool.ToolType.Button, "Heating\floor_heating_remove_32.png", "Heating\floor_heating_remove_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
+                        tool = group.AddTool("AddFSystem", Strings("Tool_AddFSystem"), Strings("Tooltip_AddFSystem"), WindowsForms.Toolsets.Tool.ToolType.LargeButtonTool, "Heating\floor_heating_add_32.png", "Heating\floor_heating_add_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
+                        tool = group.AddTool("CopyFSystem", Strings("Tool_Copy"), Strings("Tool_Copy"), WindowsForms.Toolsets.Tool.ToolType.LargeButtonTool, "Heating\floor_heating_copy_32.png", "Heating\floor_heating_copy_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
+                        tool = group.AddTool("RemoveFSystem", Strings("Tool_RemoveFSystem"), Strings("Tooltip_RemoveFSystem"), WindowsForms.Toolsets.Tool.ToolType.LargeButtonTool, "Heating\floor_heating_remove_32.png", "Heating\floor_heating_remove_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
 
                         tabProject.Groups.Add(group)
 
                         group = New WindowsForms.Toolsets.RibbonGroup("GroupProjectFSystemsLib", Strings("GroupProjectFSystemsLib"))
-                        tool = group.AddTool("AddFSystemFromLibrary", Strings("Tool_AddFSystemFromLibrary"), Strings("Tooltip_AddFSystemFromLibrary"), WindowsForms.Toolsets.Tool.ToolType.Button, "Heating\floor_heating_add_lib_32.png", "Heating\floor_heating_add_lib_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
-                        tool = group.AddTool("RefreshFSystem", Strings("Tool_RefreshFSystem"), Strings("Tooltip_RefreshFSystem"), WindowsForms.Toolsets.Tool.ToolType.Button, "Heating\floor_heating_lib_refresh_32.png", "Heating\floor_heating_lib_refresh_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
-                        tool = group.AddTool("SendFSystemToLib", Strings("Tool_SendFSystemToLib"), Strings("Tooltip_SendFSystemToLib"), WindowsForms.Toolsets.Tool.ToolType.Button, "Heating\floor_heating_sent_lib_32.png", "Heating\floor_heating_sent_lib_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
+                        tool = group.AddTool("AddFSystemFromLibrary", Strings("Tool_AddFSystemFromLibrary"), Strings("Tooltip_AddFSystemFromLibrary"), WindowsForms.Toolsets.Tool.ToolType.LargeButtonTool, "Heating\floor_heating_add_lib_32.png", "Heating\floor_heating_add_lib_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
+                        tool = group.AddTool("RefreshFSystem", Strings("Tool_RefreshFSystem"), Strings("Tooltip_RefreshFSystem"), WindowsForms.Toolsets.Tool.ToolType.LargeButtonTool, "Heating\floor_heating_lib_refresh_32.png", "Heating\floor_heating_lib_refresh_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
+                        tool = group.AddTool("SendFSystemToLib", Strings("Tool_SendFSystemToLib"), Strings("Tooltip_SendFSystemToLib"), WindowsForms.Toolsets.Tool.ToolType.LargeButtonTool, "Heating\floor_heating_sent_lib_32.png", "Heating\floor_heating_sent_lib_32.png", WindowsForms.Toolsets.Tool.ToolSize.Large, True)
 
                         tabProject.Groups.Add(group)
                     End If

@@ -69,8 +69,8 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
 
     Private Function GetToolset() As Toolset
         Dim group As New RibbonGroup("GroupSchedules", SimpleLocalization.L("Schedules", "Χρονοπρογράμματα"))
-        group.Tools.Add(New Button("AddSchedule", SimpleLocalization.L("New", "Νέο"), String.Empty, "Common\plus_16.png", "Common\plus_32.png", Tool.ToolSize.Normal, "", True, True))
-        group.Tools.Add(New Button("RemoveSchedule", SimpleLocalization.L("Remove", "Αφαίρεση"), String.Empty, "Common\minus_16.png", "Common\minus_32.png", Tool.ToolSize.Normal, "", True, True))
+        group.Tools.Add(New Button("AddSchedule", SimpleLocalization.L("New", "Νέο"), String.Empty, "Common\plus_16.png", "Common\plus_32.png", Tool.ToolSize.ButtonWithText, "", True, True))
+        group.Tools.Add(New Button("RemoveSchedule", SimpleLocalization.L("Remove", "Αφαίρεση"), String.Empty, "Common\minus_16.png", "Common\minus_32.png", Tool.ToolSize.ButtonWithText, "", True, True))
 
         Dim exportGroup = RibbonGroups.GetLibraryExportGroup(Application.Current.Language, Nothing, False, False, False)
 
