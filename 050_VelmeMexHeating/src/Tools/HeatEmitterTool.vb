@@ -71,7 +71,7 @@ Namespace Tools
 		Private ReadOnly _StatusLabel As System.Windows.Forms.Label
 		Private ReadOnly _Tooltip As Architectural.UI.Tooltip
 		
-		Private ReadOnly _MouseCursor As CursorType = CursorType.Add
+		Private ReadOnly _MouseCursor As CursorType = CursorType.InsertHeatEmitter
 		
 		Private _ContextMenu As ContextMenuStrip
 		Private _CMArrow As ToolStripMenuItem
@@ -274,7 +274,7 @@ Namespace Tools
 			Dim imageKey As String = ("Heating\radiator_32_settings.png")
 			Dim ToolKey As String = "RadiatorParameters"
 			Dim ColorsButton As New Button(ToolKey, MyStrings("Tool_Radiator" & "Parameters"), MyStrings("Tool_Radiator" & "Parameters"),
-				                          imageKey, imageKey, WindowsForms.Toolsets.Tool.ToolSize.Large, "")
+				                          imageKey, imageKey, WindowsForms.Toolsets.Tool.ToolSize.LargeWithText, "")
 			ColorsButton.Visible = (Me.Type = HeatEmitterTool.ElementType.Radiator)
 			
 			imageKey = "Architectural\wall_elevation_16.png"
@@ -345,7 +345,7 @@ Namespace Tools
 		End Sub
 		
 		Public Sub Reset() Implements ITool.Reset
-			SetCursor(CursorType.Add)
+			SetCursor(CursorType.InsertHeatEmitter)
 		End Sub
 		
 		''' <summary>
@@ -798,7 +798,7 @@ Namespace Tools
 						Dim table = dhwb.ModelTable
 						' Tank-type boilers also list the UPPER_* values; other boiler types list
 						' only the LOWER_* ones.
-						Dim isBollerTank As Boolean = table.DHWBoilerType = CrossDomain.Products.DHWBoilerTable.DHWBoilerTypes.DoubleCoil
+						Dim isBollerTank As Boolean = table.DHWBoilerType = CrossDomain.Products.DHWBoilerTable.DHWBoilerTypes.DHWBoiler_Tank
 						If isBollerTank Then
 							proGrid.AddProperties({"Name", "Flat", "PipeRouteName", "GwMode", "G", "Dt", "Efficiency", "ModelBrandName", "ModelSeriesName", "UNBOUND_ModelTable", "Model", "ModelSizing", "ModelURL", "ModelGSearch", "ModelDimensions", "m", "Thita_V", "Thita_R", "CW_T", "HW_T", "UPPER_Q", "UPPER_AREA", "UPPER_G", "UPPER_Dp", "UPPER_PORT", "LOWER_Q", "LOWER_AREA", "LOWER_G", "LOWER_Dp", "LOWER_PORT", "Point", "Elevation", "Angle", "LegendVisible",
 							                      "LegendPoint", "LegendAngle", "LegendTextHeight", "InletAccessories", "OutletAccessories"})
@@ -928,7 +928,7 @@ Namespace Tools
 				'Inlet Accessories
 				With proGrid.Properties("InletAccessories")
 					.Category = "Cat_Accessories"
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Button
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CollectionEditor
 					.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
 					' Table and Model sub-rows are added only when the list has entries.
 					If hel.InletAccessories.Count > 0 Then
@@ -938,7 +938,7 @@ Namespace Tools
 				'Outlet Accessories
 				With proGrid.Properties("OutletAccessories")
 					.Category = "Cat_Accessories"
-					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.Button
+					.EditorType = WindowsForms.PropertiesGrid.EditorTypes.CollectionEditor
 					.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
 					If hel.OutletAccessories.Count > 0 Then
 						.AddSubProperties({"Table", "Model"}, False, False)
