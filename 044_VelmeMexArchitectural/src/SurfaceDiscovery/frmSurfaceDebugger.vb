@@ -75,9 +75,9 @@ Public Class frmSurfaceDebugger
     End Sub
 
     Private Sub DrawBuilding()
-        ' When the scene carries no panel, the shared test panel is used instead.
+        ' When the scene carries no panel, the building model panel of the main form that owns this one is used.
         Dim buildingModelPanel = If(scene.BuildingModelPanel IsNot Nothing, scene.BuildingModelPanel,
-                                    Tests.Abbreviations.pnl)
+                                    TryCast(Owner, Global.VelmeMex.Applications.MainForms.frmProjectMain)?.GetPanel(Of pnlBuildingModel)())
 
         'add copies of floors to document
         For Each f As VectorDraw.Professional.vdPrimaries.vdFigure In

@@ -8,7 +8,7 @@ Public Class DrawingSnapshot
     Private ReadOnly filename As String
 
     Public Sub New(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal nameWithoutDirAndExtensions As String)
-        Dim folder = VelmeMex.Tests.TestBed.Current.GetTempImagesFolder()
+        Dim folder = ImageSnapshot.ImagesFolder
         If Not IO.Directory.Exists(folder) Then IO.Directory.CreateDirectory(folder)
         ' Characters a file name cannot hold (a floor may be named "1/2") become underscores.
         Dim safeName = String.Concat(nameWithoutDirAndExtensions.Select(Function(c) If(IO.Path.GetInvalidFileNameChars.Contains(c), "_"c, c)))

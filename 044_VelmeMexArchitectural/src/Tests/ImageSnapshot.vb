@@ -3,9 +3,9 @@ Public Class ImageSnapshot
     Dim filename As String
 
     Public Sub New(ByVal document As VectorDraw.Professional.vdObjects.vdDocument, ByVal nameWithoutDirAndExtensions As String)
-        filename = IO.Path.Combine(VelmeMex.Tests.TestBed.Current.GetTempImagesFolder(), nameWithoutDirAndExtensions) & ".png"
-        If Not IO.Directory.Exists(VelmeMex.Tests.TestBed.Current.GetTempImagesFolder()) Then
-            IO.Directory.CreateDirectory(VelmeMex.Tests.TestBed.Current.GetTempImagesFolder())
+        filename = IO.Path.Combine(ImagesFolder, nameWithoutDirAndExtensions) & ".png"
+        If Not IO.Directory.Exists(ImagesFolder) Then
+            IO.Directory.CreateDirectory(ImagesFolder)
         End If
         document.ActiveLayOut.BkColorEx = Color.White
         document.ZoomExtents()
@@ -21,6 +21,16 @@ Public Class ImageSnapshot
             Throw New Exception("Could not take snapshot")
         End If
     End Sub
+
+    ''' <summary>
+    ''' The folder the snapshots are saved in: BuildingSnapshots beside the assemblies (under tests,
+    ''' the test bed's images folder).
+    ''' </summary>
+    Public Shared ReadOnly Property ImagesFolder As String
+        Get
+            Return IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ImageSnapshot).Assembly.Location), "BuildingSnapshots")
+        End Get
+    End Property
 
     Public Sub Show()
         Process.Start(filename)

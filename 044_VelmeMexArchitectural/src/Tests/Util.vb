@@ -11,10 +11,26 @@ Public Class Util
     Public Shared Property MustSimulateViewAction As Boolean = False
 
     ''' <summary>
-    ''' Fails unless the two values differ by at most delta.
+    ''' The test bed's ControlTester (059's VelmeMex.Tests) on a control, for the panel members that the
+    ''' test bed drives. The product does not build on the tests, so it is made by name, and only
+    ''' under unit tests, where VelmeMex.Tests lies beside the test assembly.
     ''' </summary>
-    Public Shared Sub AssertDoublesAreEqual(expected As Double, actual As Double, delta As Double)
-        Microsoft.VisualStudio.TestTools.UnitTesting.Assert.AreEqual(expected, actual, delta)
-    End Sub
+    Public Shared Function NewControlTester(control As Control) As Object
+        Return Activator.CreateInstance(ControlTesterType, control)
+    End Function
+
+    ''' <summary>
+    ''' Calls one of the ControlTester's Shared methods (as NewControlTester, by name).
+    ''' </summary>
+    Public Shared Function CallControlTester(method As String, ParamArray args As Object()) As Object
+        Return ControlTesterType.InvokeMember(method, System.Reflection.BindingFlags.InvokeMethod Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static, Nothing, Nothing, args)
+    End Function
+
+    Private Shared ReadOnly Property ControlTesterType As Type
+        Get
+            TSystem.UnitTestsUtil.EnsureInUnitTests()
+            Return Type.GetType("VelmeMex.Tests.ControlTester, VelmeMex.Tests", True)
+        End Get
+    End Property
 End Class
 End Namespace

@@ -970,19 +970,19 @@ Public Class pnlBuildingModel
     End Sub
 
     Public Sub PropertyGridEnsureNonEmptyProperties() Implements IPanelWithVdraw.PropertyGridEnsureNonEmptyProperties
-        Dim ct = New ControlTester(Me)
+        Dim ct = Tests.Util.NewControlTester(Me)
         ct.PropertyGrid.ValidateNonEmptyProperties()
         ct.PropertyGrid.ValidateNonEmptyProperties()
     End Sub
 
     Public Function GetPropertyGridTextualRepresentation(Optional options As PropertyGridStringificationOptions = Nothing) As String
-        Dim ct = New ControlTester(Me)
+        Dim ct = Tests.Util.NewControlTester(Me)
         ct.PropertyGrid.ValidateNonEmptyProperties()
         Return ct.PropertyGrid.GetTextualRepresentation(options)
     End Function
 
     Public Function GetPropertyGridComboItems(propertyName As String) As IEnumerable(Of Object)
-        Dim ct = New ControlTester(Me)
+        Dim ct = Tests.Util.NewControlTester(Me)
         ct.PropertyGrid.ValidateNonEmptyProperties()
         Return ct.PropertyGrid.GetComboItems(propertyName)
     End Function
@@ -993,14 +993,14 @@ Public Class pnlBuildingModel
     ''' </summary>
     Public Sub ClickContextMenuItem(ParamArray captionLike As String()) Implements IPanelWithVdraw.ClickContextMenuItem
         _Editor2D.UnitTestsUpdateContextMenu()
-        Dim items = ControlTester.GetToolstripItems(ActiveTool)
+        Dim items As IEnumerable(Of ToolStripItem) = Tests.Util.CallControlTester("GetToolstripItems", ActiveTool)
         Dim matchingItem = items.Single(Function(i) captionLike.Any(Function(l) i.Text.Contains(l)))
-        ControlTester.ClickToolStripItem(ActiveTool, matchingItem.Text)
+        Tests.Util.CallControlTester("ClickToolStripItem", ActiveTool, matchingItem.Text)
     End Sub
 
     Public ReadOnly Property ContextMenuItems As IEnumerable(Of ToolStripItem) Implements IPanelWithVdraw.ContextMenuItems
         Get
-            Return ControlTester.GetToolstripItems(ActiveTool)
+            Return Tests.Util.CallControlTester("GetToolstripItems", ActiveTool)
         End Get
     End Property
 
@@ -1090,13 +1090,13 @@ Public Class pnlBuildingModel
 
     Public Sub Editor2dSimulatePropertyGridValueChange(propertyName As String, oldValue As Object, newValue As Object) Implements IPanelWithVdraw.Editor2dSimulatePropertyGridValueChange
         If Not UnitTestsUtil.InUnitTests Then Exit Sub
-        Dim ct = New ControlTester(Me)
+        Dim ct = Tests.Util.NewControlTester(Me)
         ct.SimulatePropertyGridValueChange(propertyName, oldValue, newValue)
     End Sub
 
     Public Sub Editor2dSimulatePropertyGridButtonClick(nodeKey As String) Implements IPanelWithVdraw.Editor2dSimulatePropertyGridButtonClick
         If Not UnitTestsUtil.InUnitTests Then Exit Sub
-        Dim ct = New ControlTester(Me)
+        Dim ct = Tests.Util.NewControlTester(Me)
         ct.SimulatePropertyGridClick(nodeKey)
     End Sub
 
@@ -1217,7 +1217,7 @@ Public Class pnlBuildingModel
     ''' </summary>
     Public Sub ShowBuildingDrawingSnapshot(Optional withElementNames As Boolean = False) Implements IPanelWithVdraw.ShowBuildingDrawingSnapshot
         If withElementNames <> _Building.ViewSettings.AddElementNamesToDebug Then
-            Abbreviations.ClickRibbonButton("AddElementNames")
+            CType(FindForm(), frmProjectMain).ClickRibbonButton("AddElementNames")
         End If
         Dim dsd = New DrawingSnapshot(_Viewer3D.Document, "building3d")
         dsd.Show()
