@@ -23,7 +23,13 @@ Public Class Util
     ''' Calls one of the ControlTester's Shared methods (as NewControlTester, by name).
     ''' </summary>
     Public Shared Function CallControlTester(method As String, ParamArray args As Object()) As Object
-        Return ControlTesterType.InvokeMember(method, System.Reflection.BindingFlags.InvokeMethod Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static, Nothing, Nothing, args)
+        Try
+            Return ControlTesterType.InvokeMember(method, System.Reflection.BindingFlags.InvokeMethod Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static, Nothing, Nothing, args)
+        Catch ex As System.Reflection.TargetInvocationException
+            ' The caller sees the tester's own exception (a disabled menu item, ...), as from a direct call.
+            System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Throw
+        End Try
     End Function
 
     Private Shared ReadOnly Property ControlTesterType As Type
