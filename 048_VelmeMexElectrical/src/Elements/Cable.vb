@@ -1645,7 +1645,7 @@ Namespace Elements
                 ' TT systems allow 0.2 s for final circuits and 1 s otherwise. Other systems allow
                 ' 0.4 s and 5 s.
                 Select Case ElectricalSettings.EarthingSystemIndex
-                    Case EarthingSystem.TT
+                    Case Libraries.EarthingSystem.TT, Libraries.EarthingSystem.TTz
                         If Circuit.IsFinalCircuit Then Return 0.2 Else Return 1
                     Case Else
                         If Circuit.IsFinalCircuit Then Return 0.4 Else Return 5
