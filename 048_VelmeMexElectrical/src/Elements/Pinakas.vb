@@ -577,12 +577,22 @@ Namespace Elements
 		End Function
 
 		''' <summary>
+		''' The form the panels call after an edit to one board (its phases, its transformer) and after an
+		''' inverter or MPPT box is built. An edited board's totals feed every board above it, so those are
+		''' recalculated too, as the panels' other edits ask with True; inverter and MPPT boxes leave before
+		''' that walk.
+		''' </summary>
+		Public Sub CalculatekWAndIncomerCable()
+			CalculatekWAndIncomerCable(True)
+		End Sub
+
+		''' <summary>
 		''' Recomputes this board's load totals, power factor, design current Ib and phase currents
 		''' L1 to L3, then sizes the incomer and extra incomer cables. Sub-board totals are read as
 		''' they stand, so each sub-board has to be calculated before its parent. With lRecursevily
 		''' set, every ancestor board is then recalculated in turn, from this board upward.
 		''' </summary>
-		Public Sub CalculatekWAndIncomerCable(Optional ByVal lRecursevily As Boolean = True)
+		Public Sub CalculatekWAndIncomerCable(ByVal lRecursevily As Boolean)
 			Dim sumkW As Double, sumkVAr As Double
 			Dim phaseLoads As New Dictionary(Of Char, Double)
 			phaseLoads.Add("R"c, 0)
