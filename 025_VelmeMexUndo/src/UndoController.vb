@@ -51,7 +51,7 @@ Public Class UndoController
 	''' A merged cmd is not stored itself; only its changes are appended to the last command.
 	''' </summary>
 	Private Sub AddCommand(cmd As Command)
-		If SimilarWithLast(cmd) Then
+		If SimilarWithLast(cmd) OrElse SameGroupAsLast(cmd) Then
 			Dim lLast As Command = _Commands(_Commands.Count - 1)
 			lLast.Changes.AddRange(cmd.Changes)
 		Else
@@ -98,6 +98,23 @@ Public Class UndoController
 
 		Return True
 	End Function 'SimilarWithLast
+
+	''' <summary>
+	''' A command whose changes all belong to the change group of every change of the last command, made
+	''' within the same two seconds, is one step with it: an action that raises its changes in several
+	''' commands (the copies of an array) is undone and redone at once.
+	''' </summary>
+	Private Function SameGroupAsLast(ByVal cmd As Command) As Boolean
+		If _Commands.Count = 0 OrElse cmd.Changes.Count = 0 Then Return False
+		Dim group As String = cmd.Changes(0).ChangeGroup
+		If String.IsNullOrEmpty(group) Then Return False
+		Dim lLast As Command = _Commands(_Commands.Count - 1)
+		If lLast.Changes.Count = 0 Then Return False
+		If Not cmd.Changes.All(Function(c) c.ChangeGroup = group) Then Return False
+		If Not lLast.Changes.All(Function(c) c.ChangeGroup = group) Then Return False
+		If DateDiff(DateInterval.Second, lLast.TimeStamp, cmd.TimeStamp) > 2 Then Return False
+		Return True
+	End Function 'SameGroupAsLast
 
 	''' <summary>
 	''' A new edit after an undo discards every undone command, so those can no longer be redone.

@@ -40,6 +40,12 @@ Imports VelmeMex.TSystem.ComponentModel
     Public Property ElementModified() As Object = Nothing
 
     ''' <summary>
+    ''' Name of the group of changes that one action makes in several commands (e.g. "Array"): the undo
+    ''' list keeps such commands as one step. Empty when the change belongs to no group.
+    ''' </summary>
+    Public ReadOnly Property ChangeGroup As String = ""
+
+    ''' <summary>
     ''' Event type (Add, Delete, Modify value).
     ''' </summary>
     Public ReadOnly Property ChangeType As ChangeTypes
@@ -169,6 +175,17 @@ Imports VelmeMex.TSystem.ComponentModel
         ' not yet in the list, which keeps appending. IIf evaluates both branches, so List.IndexOf
         ' always runs and List must not be Nothing.
         MyC._index = IIf(index = -1, List.IndexOf(DataObject), index)
+        Return MyC
+    End Function
+
+    ''' <summary>
+    ''' Adding the object to the list as one change of the group ChangeGroup (see UndoController).
+    ''' Control is the IControl to update, or Nothing; it is typed Object so that calls by position
+    ''' keep the form above, where the fourth argument is a description.
+    ''' </summary>
+    Public Shared Function AddToList(ElementObject As Object, List As IList, Control As Object, ChangeGroup As String) As UndoableChange
+        Dim MyC = AddToList(ElementObject, List, DirectCast(Control, IControl))
+        MyC._ChangeGroup = ChangeGroup
         Return MyC
     End Function
 

@@ -90,10 +90,10 @@ Namespace Tools
                     clone.UpdateGeometry(Nothing)
                     ' The changes are only collected and returned, not applied. Every copy shares
                     ' the change group "Array" and targets Building.Elements.
-                    changes.Add(UndoableChange.AddToList(dataObject:=clone,
+                    changes.Add(UndoableChange.AddToList(ElementObject:=clone,
                                                          List:=Building.Elements,
-                                                         XControl:=Nothing,
-                                                         description:="Array"))
+                                                         Control:=Nothing,
+                                                         ChangeGroup:="Array"))
                 Next
             Next
             Return changes
@@ -194,10 +194,10 @@ Namespace Tools
                     s.InsertionPoint = s.InsertionPoint.Polar(Angle.DToR(parameters.StartAngle) + alpha * i, parameters.Radius)
                     s.InsertionPoint3D = s.InsertionPoint3D.Polar(Angle.DToR(parameters.StartAngle) + alpha * i, parameters.Radius)
 
-                    changes.Add(UndoableChange.AddToList(dataObject:=s,
+                    changes.Add(UndoableChange.AddToList(ElementObject:=s,
                                                          List:=Building.Elements,
-                                                         XControl:=Nothing,
-                                                         description:="Array"))
+                                                         Control:=Nothing,
+                                                         ChangeGroup:="Array"))
                 Next
             ElseIf TypeOf (l) Is PVArray_Symbol Then
                 Dim pvArray_orig As PVArray_Symbol = CType(l, PVArray_Symbol)
@@ -217,10 +217,10 @@ Namespace Tools
                     pvArray.LegendPoint = pvArray.Point.Polar(lpAngle, lpDist)
                     pvArray.UpdateGeometry(Nothing)
 
-                    changes.Add(UndoableChange.AddToList(dataObject:=pvArray,
+                    changes.Add(UndoableChange.AddToList(ElementObject:=pvArray,
                                                          List:=Building.Elements,
-                                                         XControl:=Nothing,
-                                                         description:="Array"))
+                                                         Control:=Nothing,
+                                                         ChangeGroup:="Array"))
                 Next
             ElseIf TypeOf (l) Is PVStringFloorPlan Then
                 Dim pvString_orig As PVStringFloorPlan = CType(l, PVStringFloorPlan)
@@ -239,10 +239,10 @@ Namespace Tools
                     pvString.TagPoint = pvString.Point.Polar(lpAngle, lpDist)
                     pvString.UpdateGeometry(Nothing)
 
-                    changes.Add(UndoableChange.AddToList(dataObject:=pvString,
+                    changes.Add(UndoableChange.AddToList(ElementObject:=pvString,
                                                          List:=Building.Elements,
-                                                         XControl:=Nothing,
-                                                         description:="Array"))
+                                                         Control:=Nothing,
+                                                         ChangeGroup:="Array"))
                 Next
             End If
 
