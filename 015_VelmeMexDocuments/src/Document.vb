@@ -194,6 +194,26 @@ Public Class Document
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' The template's style named after the size ("ExtraSmall"), or Nothing when it has none.
+    ''' </summary>
+    Public Function GetStyle(size As Style.StyleSize) As Style
+        Return GetStyle(size.ToString)
+    End Function
+
+    ''' <summary>
+    ''' The size-named style in the given tint: Headers gives the bold header style of that size
+    ''' ("HeaderExtraSmall").
+    ''' </summary>
+    Public Function GetStyle(size As Style.StyleSize, tint As Style.StyleTint) As Style
+        Select Case tint
+            Case Style.StyleTint.Headers
+                Return GetStyle("Header" & size.ToString)
+            Case Else
+                Return GetStyle(size)
+        End Select
+    End Function
+
     Public Overloads Function AddParagraph(Text As String, style As Style) As Paragraph
         Dim Paragraph As New Paragraph(Text, style, Style.HorizontalAlignments.Undefined)
         _ActiveSection.Content.Add(Paragraph)

@@ -85,6 +85,21 @@ Public Class Style
         ''' <summary>The bookmarks a report puts before each of its parts: styled as the first level of the table of contents.</summary>
         Index = TocEntryLevel1
 
+        ''' <summary>
+        ''' The headings of the electrical reports, each a style of its own in the report templates
+        ''' (Template.ReportHeadingStyles), from the document title down to a drawing page's heading.
+        ''' </summary>
+        DocumentTitle = 40
+        Title1
+        H1
+        SectionTitle
+        HeaderMedium
+        SubHeaderLevel1
+        isHeading3
+        Text_Header
+        ListItem
+        pdf_Page
+
         Custom = 100
         ''' <summary>Other names the reports use: a heading, a third-level caption, an anchor (bookmark) line, a table title.</summary>
         Heading = Heading1
@@ -129,6 +144,21 @@ Public Class Style
         Centered = Center
         Centre = Center
         Justify = Justified
+    End Enum
+
+    ''' <summary>
+    ''' The text sizes of the report templates' size-named styles ("ExtraSmall" is 7.5 pt); see
+    ''' Document.GetStyle(StyleSize, StyleTint).
+    ''' </summary>
+    Public Enum StyleSize
+        ExtraSmall
+    End Enum
+
+    ''' <summary>
+    ''' A variant of a size-named style: Headers is its bold header form ("HeaderExtraSmall").
+    ''' </summary>
+    Public Enum StyleTint
+        Headers
     End Enum
 
     Public Enum VerticalAlignments

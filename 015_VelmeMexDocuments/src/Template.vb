@@ -74,6 +74,7 @@ Public Class Template
         Dim Cap As New Style("Caption", Style.StyleType.Caption, "Arial", 9, Style.HorizontalAlignments.Left, False, True, False, 0.2, 0.2, Drawing.Color.DarkGray, Nothing)
 
         T.Styles.AddRange({H1, H2, H3, Pl, TC, TH, Ti, STi, HF, FF, PN, Cap})
+        T.Styles.AddRange(ReportHeadingStyles("Arial"))
 
         ' The section must exist before the headers are built, because the header widths below
         ' are read from it.
@@ -291,10 +292,29 @@ Public Class Template
         ' Plain-typed size variant (Equation, Small, Label, Value, Unit, Symbol and the rest)
         ' must stay after Pl, or type lookups will pick up a sized variant instead.
         T.Styles.AddRange({H1, H2, H3, Pl, TC, TH, Ti, STi, HF, HFs, FF, FFs, TH1, TH2, TH3, PN, FFg, Eq, EqS, SS, XLS, SB, LS, Cap, S, T1, T1S, L, XL, SLa, Lab, T1La, LL, XLL, HS, HT1, HT2, HL, HXL, SU, T1U, U, LU, XLU, SV, T1V, T2V, V, LV, XLV})
+        T.Styles.AddRange(ReportHeadingStyles("Arial"))
 
         T.DefaultSection = New Section(ProjectName, Section.PageOrientations.Portrait, Section.PaperSizes.A4, -1)
 
         Return T
+    End Function
+
+    ''' <summary>
+    ''' The electrical reports' heading styles, one of each type, largest first: bold from the
+    ''' document title (24 pt) to a plain-text heading (10 pt); a list item and a drawing page's heading
+    ''' are plain.
+    ''' </summary>
+    Public Shared Function ReportHeadingStyles(fontName As String) As Style()
+        Return {New Style("DocumentTitle", Style.StyleType.DocumentTitle, fontName, 24, Style.HorizontalAlignments.Left, True, False, False, 0.5, 0.2),
+                New Style("Title1", Style.StyleType.Title1, fontName, 20, Style.HorizontalAlignments.Left, True, False, False, 0.5, 0.2),
+                New Style("H1", Style.StyleType.H1, fontName, 18, Style.HorizontalAlignments.Left, True, False, False, 0.4, 0.2),
+                New Style("SectionTitle", Style.StyleType.SectionTitle, fontName, 16, Style.HorizontalAlignments.Left, True, False, False, 0.3, 0.2),
+                New Style("HeaderMedium", Style.StyleType.HeaderMedium, fontName, 14, Style.HorizontalAlignments.Left, True, False, False, 0.3, 0.1),
+                New Style("SubHeaderLevel1", Style.StyleType.SubHeaderLevel1, fontName, 13, Style.HorizontalAlignments.Left, True, False, False, 0.2, 0.1),
+                New Style("isHeading3", Style.StyleType.isHeading3, fontName, 12, Style.HorizontalAlignments.Left, True, False, False, 0.2, 0.1),
+                New Style("Text_Header", Style.StyleType.Text_Header, fontName, 10, Style.HorizontalAlignments.Left, True, False, False, 0.2, 0.1),
+                New Style("ListItem", Style.StyleType.ListItem, fontName, 9, Style.HorizontalAlignments.Left, False, False, False, 0, 0),
+                New Style("pdf_Page", Style.StyleType.pdf_Page, fontName, 8, Style.HorizontalAlignments.Left, False, True, False, 0, 0)}
     End Function
 
     ''' <summary>

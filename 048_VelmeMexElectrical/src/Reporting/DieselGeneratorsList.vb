@@ -79,7 +79,7 @@ Public Class DieselGeneratorsList : Inherits Section
       For Each Family As DieselGeneratorTable In _Families
          ' One bookmark per family, titled with its full name, so each family can be reached from
          ' the document outline.
-         Content.Add(New Bookmark(Family.FullName, _Doc.GetStyle(Style.StyleType.Bookmark)))
+         Content.Add(New Bookmark(Family.FullName, _Doc.GetStyle(Style.StyleType.DocumentTitle)))
          Content.Add(GetHeaderTable(Family))
          Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall")))
          Content.Add(GetIndicativePhotoTable(Family))

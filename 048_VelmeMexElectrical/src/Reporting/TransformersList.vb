@@ -54,7 +54,7 @@ Public Class TransformersList
         ' InvalidCastException here.
         For Each Family As TransformerTable In _Families
 
-            Content.Add(New Bookmark(Family.FullName, _Doc.GetStyle(Style.StyleType.Bookmark)))
+            Content.Add(New Bookmark(Family.FullName, _Doc.GetStyle(Style.StyleType.Title1)))
 
             Content.Add(GetHeaderTable(Family))
             content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall"), Style.HorizontalAlignments.Default))

@@ -130,7 +130,7 @@ Namespace Reports
         ''' </summary>
         Private Sub AddElements(p As Pinakas, c As Circuit)
 
-            Content.Add(New Bookmark(String.Format("{0}, {1}{2} , {3}", p.ShortName, _Strings.LocalizedString("Line"), c.SingleLineNo, Me.Title), _Doc.GetStyle(Style.StyleType.Bookmark)))
+            Content.Add(New Bookmark(String.Format("{0}, {1}{2} , {3}", p.ShortName, _Strings.LocalizedString("Line"), c.SingleLineNo, Me.Title), _Doc.GetStyle(Style.StyleType.SubHeaderLevel1)))
             Dim TableHead As New Table(PageNetWidth, New Single() {25, 75})
             TableHead.Cell_ActiveStyle = _Doc.GetStyle("ExtraSmall")
             TableHead.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Left

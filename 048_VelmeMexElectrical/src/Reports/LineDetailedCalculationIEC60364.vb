@@ -116,7 +116,7 @@ Public Class LineDetailedCalculationIEC60364 : Inherits Documents.Section : Impl
         Content.Add(New Documents.Bookmark(String.Format("{0}, {1}{2} , {3}",
                                                          {p.ShortName,
                                                           _Strings.LocalizedString("Line"), c.SingleLineNo,
-                                                          Title}), _Doc.GetStyle(Documents.Style.StyleType.Bookmark)))
+                                                          Title}), _Doc.GetStyle(Documents.Style.StyleType.isHeading3)))
         '======================================================0
         'Πίνακας Γραμμής
         '=======================================================

@@ -60,7 +60,7 @@ Namespace Reports
         RaiseEvent FillStatusChanged($"{_strings.LocalizedString("Panel")}: {pin.ShortName} ({pos}/{count})",
                                      count, pos)
 
-        Content.Add(New Bookmark($"{pin.ShortName} , {Title}", _doc.GetStyle(Style.StyleType.Bookmark)))
+        Content.Add(New Bookmark($"{pin.ShortName} , {Title}", _doc.GetStyle(Style.StyleType.HeaderMedium)))
         Content.Add(GetHeaderTable())
         Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
         Content.Add(GetBody1Table(pin))

@@ -90,7 +90,7 @@ Public Class ListOfLoadsAlt : Inherits Section
                     p.ShortName, pinakasNo.ToString, pinakesCount.ToString), _
                         pinakesCount, pinakasNo)
             Content.Add(New Bookmark(String.Format("{0} , {1}", p.ShortName, Title), _
-                _doc.GetStyle(Style.StyleType.Bookmark)))
+                _doc.GetStyle(Style.StyleType.ListItem)))
 
             ' The project header repeats for each panel, because every panel except the last ends
             ' with a page break.

@@ -41,10 +41,10 @@ Namespace Reports
             ' exists when the tables are placed.
             Me.InitializeHeaderFooter()
             Me.Content.Add(Template.ReportSectionTitle(_doc, Me.PageNetWidth, Me.Title, _strings.LocalizedString("Project"), $"{_RS.Office} {_project.Name}"))
-            Me.Content.Add(New Documents.Paragraph(" ", _doc.GetStyle(Documents.Style.StyleType.TableCell)))
+            Me.Content.Add(New Documents.Paragraph(" ", _doc.GetStyle(Documents.Style.StyleSize.ExtraSmall)))
             Me.Content.Add(New Documents.Bookmark($"{Me.Title}", _doc.GetStyle(Documents.Style.StyleType.Title)))
             Me.Content.Add(Me.GetHeaderTable)
-            Me.Content.Add(New Documents.Paragraph(" ", _doc.GetStyle(Documents.Style.StyleType.TableCell)))
+            Me.Content.Add(New Documents.Paragraph(" ", _doc.GetStyle(Documents.Style.StyleSize.ExtraSmall)))
             Me.Content.Add(GetBodyTable)
         End Sub
         Private Function GetBodyTable() As Documents.Table
@@ -54,7 +54,7 @@ Namespace Reports
             ' weights add up to 100.
             Dim t As New Documents.Table(Me.PageNetWidth, {3, 7, 7, 20, 7, 4, 4, 4, 4, 4, 4, 4, 4, 12, 4, 4, 4})
             With t
-                .Cell_ActiveStyle = _doc.GetStyle(Documents.Style.StyleType.TableHeader)
+                .Cell_ActiveStyle = _doc.GetStyle(Documents.Style.StyleSize.ExtraSmall, Documents.Style.StyleTint.Headers)
                 .Cell_ActiveHorizontalAlignment = Documents.Style.HorizontalAlignments.Center
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
                 .AddCell(_strings.LocalizedString("General"), colspan:=5, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
@@ -85,7 +85,7 @@ Namespace Reports
                 .AddCells({"", "", "", "", "", "(kW)", "(kW)", "(kW)", "(kW)", "(kW)", "(kW)", "", "(Α)", "", "(m)", "(%)", "(%)"}, nBorderBottom:=0.02, nBorderRight:=0.02, nBorderLeft:=0.02, nBorderTop:=0.02)
                 ' The header rows use the tinted style and background. These two settings switch
                 ' the board rows back to the plain small style with no fill.
-                .Cell_ActiveStyle = _doc.GetStyle(Documents.Style.StyleType.TableCell)
+                .Cell_ActiveStyle = _doc.GetStyle(Documents.Style.StyleSize.ExtraSmall)
                 .Cell_ActiveBackColor = Nothing
                 For Each p In _listPinakes
                     ' The row number comes from the board's position in the list. IndexOf returns

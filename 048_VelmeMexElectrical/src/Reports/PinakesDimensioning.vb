@@ -78,7 +78,7 @@ Namespace Reports
 			Content.Clear()
 
 			'TITLE
-			Content.Add(New Bookmark(Title, _Doc.GetStyle(Style.StyleType.Bookmark)))
+			Content.Add(New Bookmark(Title, _Doc.GetStyle(Style.StyleType.H1)))
 
 			For Each Panel In _Pinakes
 

@@ -112,7 +112,7 @@ Namespace Reports
         ''' </summary>
         Public Sub FillContent() Implements IDeferredProduction.FillContent
             Me.Content.Clear()
-            Me.Content.Add(New Bookmark($"{_Project.FullName} , {Me.Title}", _Doc.GetStyle(Style.StyleType.Bookmark)))
+            Me.Content.Add(New Bookmark($"{_Project.FullName} , {Me.Title}", _Doc.GetStyle(Style.StyleType.Text_Header)))
 
             Dim paths = _sketcher.SaveSymbolsLegendToFiles(_SymbolsToDocument, _Project, ".pdf", Drawings.Constants.AutoCADVersions.DWG2013)
 

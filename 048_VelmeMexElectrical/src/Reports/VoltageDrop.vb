@@ -61,7 +61,7 @@ Namespace Reports
             Dim _sPage As String = SimpleLocalization.L("Page", "Σελίδα")
             Dim _sOf As String = SimpleLocalization.L("of", "από")
             Content.Clear()
-            Content.Add(New Bookmark(Title, _doc.GetStyle(Style.StyleType.Bookmark)))
+            Content.Add(New Bookmark(Title, _doc.GetStyle(Style.StyleType.SectionTitle)))
 
             For Each p As Pinakas In _pinakes
                 ' IndexOf gives the position of the first matching entry, so a panel listed twice
@@ -72,7 +72,7 @@ Namespace Reports
                 Dim vd As vdDocument = _sketcher.VoltageDropDrawingOfPanel(p, _project)
                 ' One drawing is one page, so the bookmark always reads like "P1 , Title , Page 1
                 ' of 1".
-                Content.Add(New Bookmark(String.Format("{0} , {1} , {2} 1 {3} 1", p.ShortName, Title, _sPage, _sOf), _doc.GetStyle(Style.StyleType.Bookmark)))
+                Content.Add(New Bookmark(String.Format("{0} , {1} , {2} 1 {3} 1", p.ShortName, Title, _sPage, _sOf), _doc.GetStyle(Style.StyleType.pdf_Page)))
                 ' Each panel is exported to its own new temporary PDF file.
                 Dim tempFilename As String = Application.Current.Folders.GetTempFilepath(".pdf", "", True)
                 vd.FileProperties.PDFExportProperties = vdFileProperties.PDFExportPropertiesFlags.modelSpace Or vdFileProperties.PDFExportPropertiesFlags.paperSpace Or vdFileProperties.PDFExportPropertiesFlags.ActiveLayout
