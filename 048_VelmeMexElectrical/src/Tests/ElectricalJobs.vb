@@ -57,6 +57,19 @@ Namespace Tests
             Assert.IsTrue(cable.DU > 0 AndAlso cable.DU <= cable.DUmax, $"ΔU {cable.DU}")
         End Sub
 
+        <TestMethod()> Public Sub DisconnectionTimeUnderTTz()
+            ' A TTz supply takes the TT disconnection times (0.2 s final, 1 s distribution); TN-S takes 0.4 s and 5 s.
+            Dim project As New ElectricalProject("Job E25 TTz", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            Dim final As Boolean = circuit.IsFinalCircuit
+            project.ElectricalSettings.EarthingSystemIndex = CType(Libraries.EarthingSystem.TTz, VelmeMex.Electrical.EarthingSystem)
+            Assert.AreEqual(If(final, 0.2, 1.0), circuit.Cable.tmax)
+            project.ElectricalSettings.EarthingSystemIndex = VelmeMex.Electrical.EarthingSystem.TN_S
+            Assert.AreEqual(If(final, 0.4, 5.0), circuit.Cable.tmax)
+        End Sub
+
         <TestMethod()> Public Sub TrippingTimeReadFromTheCurve()
             ' A B-curve device rated 16 A: its band ends at the instantaneous trip of 5×In (80 A).
             Dim group As New CharacteristicsGroup With {.DeviceType = CharacteristicsGroup.DeviceTypes.MCB_Curve_B}
