@@ -421,6 +421,12 @@ Public Class PDFConverter
     Private Sub WriteElement(element As Element)
 
         If TypeOf element Is PDFPage Then
+            ' FitToPage, FitWidth and ShrinkToFit set the page inside this section's page, in the flow.
+            Select Case CType(element, PDFPage).SizeMode
+                Case Global.VelmeMex.Documents.PDFPage.SizeModes.FitToPage, Global.VelmeMex.Documents.PDFPage.SizeModes.FitWidth, Global.VelmeMex.Documents.PDFPage.SizeModes.ShrinkToFit
+                    idocument.Add(PDFContentToImage(CType(element, PDFPage)))
+                    Exit Sub
+            End Select
             ' The counter is advanced by hand for a copied page. Only page 1 of the source
             ' file is copied.
             currentPageNumber += 1
@@ -801,7 +807,26 @@ Public Class PDFConverter
         ' ScaleToFit keeps the aspect ratio.
         Dim formXObject As PdfFormXObject = page.CopyAsFormXObject(Me.pdfDoc)
         Dim image As iText.Layout.Element.Image = New iText.Layout.Element.Image(formXObject)
-        image.ScaleToFit(cmToPoints(pdfPage.RectangleToFit.Width), cmToPoints(pdfPage.RectangleToFit.Height))
+        Select Case pdfPage.SizeMode
+            Case Global.VelmeMex.Documents.PDFPage.SizeModes.FitToPage, Global.VelmeMex.Documents.PDFPage.SizeModes.FitWidth, Global.VelmeMex.Documents.PDFPage.SizeModes.ShrinkToFit
+                ' The section's net area in the page's own axes: a page turned by 90 degrees has its
+                ' height across the sheet.
+                Dim netWidth As Single = cmToPoints(currentSection.PageNetWidth)
+                Dim netHeight As Single = cmToPoints(currentSection.PageHeight - currentSection.MarginTop - currentSection.MarginBottom)
+                Dim turned As Boolean = CInt(pdfPage.Rotation) Mod 180 <> 0
+                Dim fitWidth As Single = If(turned, netHeight, netWidth), fitHeight As Single = If(turned, netWidth, netHeight)
+                Dim pageSize = page.GetPageSize()
+                Select Case pdfPage.SizeMode
+                    Case Global.VelmeMex.Documents.PDFPage.SizeModes.FitToPage
+                        image.ScaleToFit(fitWidth, fitHeight)
+                    Case Global.VelmeMex.Documents.PDFPage.SizeModes.FitWidth
+                        If turned Then image.ScaleToFit(Single.MaxValue, fitHeight) Else image.ScaleToFit(fitWidth, Single.MaxValue)
+                    Case Global.VelmeMex.Documents.PDFPage.SizeModes.ShrinkToFit
+                        If pageSize.GetWidth() > fitWidth OrElse pageSize.GetHeight() > fitHeight Then image.ScaleToFit(fitWidth, fitHeight)
+                End Select
+            Case Else
+                image.ScaleToFit(cmToPoints(pdfPage.RectangleToFit.Width), cmToPoints(pdfPage.RectangleToFit.Height))
+        End Select
         image.SetRotationAngle(CSng(DToR(pdfPage.Rotation)))
         image.SetPadding(0)
         image.SetHorizontalAlignment(HorizontalAlignment.CENTER)

@@ -9,6 +9,12 @@ Public Class PDFPage
     Public Enum SizeModes
         Percent
         FitInSize
+        ''' <summary>The page set inside the report page's net area (PDFConverter), as large as fits.</summary>
+        FitToPage
+        ''' <summary>The page scaled to the width of the report page's net area.</summary>
+        FitWidth
+        ''' <summary>The page at its own size, or as large as fits when it is larger than the net area.</summary>
+        ShrinkToFit
     End Enum
     Public Property Filepath As String
     Public Property FileContents As Byte()

@@ -74,6 +74,8 @@ Public Class Section
     Public Enum PageOrientations
         Portrait
         Landscape
+        ''' <summary>A section's default orientation, the one New gives when none is named.</summary>
+        [Default] = Portrait
     End Enum
 
     Public Enum PageNumberFormats
@@ -88,6 +90,8 @@ Public Class Section
         A4 = 4
         A5 = 5
         A6 = 6
+        ''' <summary>A section's default paper size, the one New gives when none is named.</summary>
+        [Default] = A4
     End Enum
 
     Public Enum Types

@@ -122,6 +122,7 @@ Public Class Style
         SubSectionTitle = Subtitle
         Normal = Plain
         Paragraph = Plain
+        Text = Plain
         TableHeading = TableHeader
         TableTotal = TableCell
     End Enum
@@ -144,6 +145,9 @@ Public Class Style
         Centered = Center
         Centre = Center
         Justify = Justified
+        ''' <summary>Text stretched (expanded) to both margins: justified.</summary>
+        Stretch = Justified
+        Expanded = Justified
     End Enum
 
     ''' <summary>

@@ -106,7 +106,7 @@ Namespace Reports
                     table2.AddCell(m.ToString, , , , , , , 0.02, 0, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
 
                     ' The picture file depends on the chosen manufacturer.
-                    Dim img As New Image(Application.Current.Folders.StartupPath("Pictures\SwitchgearMaterials\" & m.ManufacturerImageFileName(_Manufacturer)), -1, True, Documents.Style.HorizontalAlignments.Justified)
+                    Dim img As New Image(Application.Current.Folders.StartupPath("Pictures\SwitchgearMaterials\" & m.ManufacturerImageFileName(_Manufacturer)), -1, True, Documents.Style.HorizontalAlignments.Stretch)
                     ' Division binds first, for example 4 materials give 20 / 4 - 1 = 4.
                     img.Height = CSng(20 / c.GetMaterials.Length - 1)
                     img.Width = 7.5

@@ -21,7 +21,7 @@ Namespace Reports
 
             ' The style is added only when missing, so building the cover again adds no duplicate
             ' style.
-            If doc.GetStyle("Arial13") Is Nothing Then doc.Styles.Add(New Documents.Style("Arial13", Documents.Style.StyleType.Custom, "Arial", 13, Documents.Style.HorizontalAlignments.Justified, False, False, False, 0, 0))
+            If doc.GetStyle("Arial13") Is Nothing Then doc.Styles.Add(New Documents.Style("Arial13", Documents.Style.StyleType.Text, "Arial", 13, Documents.Style.HorizontalAlignments.Stretch, False, False, False, 0, 0))
 
             Dim electrician = project.Electrician
             ' The electrician block is one multi-line string placed in a single table cell.

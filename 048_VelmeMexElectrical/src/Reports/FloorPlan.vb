@@ -205,7 +205,7 @@ Public Class FloorPlan
         _dc.Document.SaveAs(file)
         Dim pdfPage As New PDFPage(file)
         ' FitWidth scales the exported page to the width of the report page.
-        pdfPage.SizeMode = PDFPage.SizeModes.FitInSize
+        pdfPage.SizeMode = PDFPage.SizeModes.FitWidth
         Content.Add(pdfPage)
     End Sub
 

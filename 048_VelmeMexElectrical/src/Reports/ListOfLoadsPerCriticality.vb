@@ -25,7 +25,7 @@ Namespace Reports
 
         Public Sub New(ByVal Document As Documents.Document, ByVal criticalities() As LoadCriticality.LoadCriticalities,
          ByVal project As ElectricalProject, ByVal pinakes As TSystem.ComponentModel.ExtendedList(Of Pinakas))
-            MyBase.New("", Section.PageOrientations.Portrait, Section.PaperSizes.A4, -1)
+            MyBase.New("", Section.PageOrientations.Default, Section.PaperSizes.Default, -1)
             ' The string file is picked by this type's name and the current application language.
             _strings = New LocalizedStrings(String.Format("ElectricalDesign\rpt{0}_{1}", TypeName(Me), Applications.Application.Current.Language))
             MyBase.Title = _strings.LocalizedString("Title")

@@ -107,7 +107,7 @@ Namespace Reports
 					                                                 VectorDraw.Professional.vdObjects.vdFileProperties.PDFExportPropertiesFlags.ExportSolidFill
 					DC.Document.SaveAs(PDF)
 					' ShrinkToFit keeps a drawing larger than the sheet inside the page.
-					Dim PDFP = New PDFPage(PDF, 1, 0, 100) With {.SizeMode = PDFPage.SizeModes.FitInSize}
+					Dim PDFP = New PDFPage(PDF, 1, 0, 100) With {.SizeMode = PDFPage.SizeModes.ShrinkToFit}
 
 					If Panel.Dimensions.PrintSettings.Landscape Then PDFP.Rotation = 90
 

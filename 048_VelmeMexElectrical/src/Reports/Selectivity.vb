@@ -94,7 +94,7 @@ Namespace Reports
                 If _Sketcher.Doc.ExportAsPDF(SelectivityDrawing) = False Then
                 Else
                     Dim SelectivityPage As New Documents.PDFPage(SelectivityDrawing, 1, , 100)
-                    SelectivityPage.SizeMode = Documents.PDFPage.SizeModes.FitInSize
+                    SelectivityPage.SizeMode = Documents.PDFPage.SizeModes.FitToPage
                     MyBase.Content.Add(SelectivityPage)
 
                     ' Breaks go only between panels. The check compares by reference with the last

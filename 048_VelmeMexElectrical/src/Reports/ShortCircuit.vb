@@ -96,7 +96,7 @@ Namespace Reports
                 vdDoc.SaveAs(ShortCircuitDrawing)
 
                 Dim ShortCircuitPage As New Documents.PDFPage(ShortCircuitDrawing, 1, , 100)
-                ShortCircuitPage.SizeMode = Documents.PDFPage.SizeModes.FitInSize
+                ShortCircuitPage.SizeMode = Documents.PDFPage.SizeModes.FitToPage
                 MyBase.Content.Add(ShortCircuitPage)
 
                 ' Page breaks go only between panels, with none after the last one.

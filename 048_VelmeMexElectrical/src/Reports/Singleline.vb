@@ -130,7 +130,7 @@ Namespace Reports
                     _singleliner.Document.ExportAsPDF(SinglelinePageFilepath)
 
                     Dim SinglelinePage As New Documents.PDFPage(SinglelinePageFilepath, 1, , 100)
-                    SinglelinePage.SizeMode = Documents.PDFPage.SizeModes.FitInSize
+                    SinglelinePage.SizeMode = Documents.PDFPage.SizeModes.FitToPage
                     MyBase.Content.Add(SinglelinePage)
 
                 Next

@@ -30,7 +30,7 @@ Public Class SupplyCableCalculationIEC60364
 	End Sub
 
 	Public Sub New(Document As Document, project As ElectricalProject, listPinakes As ExtendedList(Of Pinakas))
-		MyBase.New("", PageOrientations.Portrait, PaperSizes.A4)
+		MyBase.New("", PageOrientations.Default, PaperSizes.A4)
 		_project = project
 		_RS = project.ReportSettings
 		_doc = Document

@@ -234,7 +234,7 @@ Namespace Installations.Reports
                                                "ΕΝΤΥΠΟ 57.14/12",
                                                ArialNoSpaceStyle))
 
-            doc.Add(New Documents.Paragraph("ΔΙΑΧΕΙΡΙΣΤΗΣ ΕΛΛΗΝΙΚΟΥ ΔΙΚΤΥΟΥ ΔΙΑΝΟΜΗΣ ΗΛΕΚΤΡΙΚΗ ΕΝΕΡΓΕΙΑΣ Α.Ε.", ArialNoSpaceStyle, Documents.Style.HorizontalAlignments.Justified))
+            doc.Add(New Documents.Paragraph("ΔΙΑΧΕΙΡΙΣΤΗΣ ΕΛΛΗΝΙΚΟΥ ΔΙΚΤΥΟΥ ΔΙΑΝΟΜΗΣ ΗΛΕΚΤΡΙΚΗ ΕΝΕΡΓΕΙΑΣ Α.Ε.", ArialNoSpaceStyle, Documents.Style.HorizontalAlignments.Expanded))
             Return doc
         End Function
 
