@@ -70,6 +70,37 @@ Namespace Tests
             Assert.AreEqual(If(final, 0.4, 5.0), circuit.Cable.tmax)
         End Sub
 
+        <TestMethod()> Public Sub ListOfSwitchboardsBecomesPdf()
+            Dim project As New ElectricalProject("Job E25 reports", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Load.kW = 3
+            circuit.Cable.Length = 30
+            board.CalculatekWAndIncomerCable(True)
+            Dim doc As New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports("", Nothing))
+            Dim boards As New VelmeMex.TSystem.ComponentModel.ExtendedList(Of Pinakas)
+            boards.Add(board)
+            Dim report As New Reports.ListOfSwitchboards(doc, project, boards)
+            report.FillContent()
+            doc.Sections.Add(report)
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".pdf")
+            Dim converter As New VelmeMex.Documents.PDFConverter("")
+            Dim failure As Exception = Nothing
+            AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+            Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+            Using pdf = UglyToad.PdfPig.PdfDocument.Open(file)
+                ' The board's row is in the template's ExtraSmall style (7.5 pt), the heads in its bold
+                ' HeaderExtraSmall.
+                Dim words = pdf.GetPage(1).GetWords().ToList()
+                Assert.AreEqual(7.5, words.First(Function(w) w.Text = board.ShortName).Letters(0).PointSize, 0.01)
+                Dim head = words.First(Function(w) w.Text = "Nr").Letters(0)
+                Assert.AreEqual(7.5, head.PointSize, 0.01)
+                StringAssert.Contains(head.FontName, "Bold")
+            End Using
+            IO.File.Delete(file)
+        End Sub
+
         <TestMethod()> Public Sub TrippingTimeReadFromTheCurve()
             ' A B-curve device rated 16 A: its band ends at the instantaneous trip of 5×In (80 A).
             Dim group As New CharacteristicsGroup With {.DeviceType = CharacteristicsGroup.DeviceTypes.MCB_Curve_B}
