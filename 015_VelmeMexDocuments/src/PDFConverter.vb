@@ -544,6 +544,8 @@ Public Class PDFConverter
         iParagraph.SetMarginBottom(cmToPoints(style.SpaceAfter) + style.FontSize * BELOW_BASELINE_FACTOR)
         iParagraph.SetMultipliedLeading(paragraph.LineSpacing)
         iParagraph.SetFontSize(style.FontSize)
+        If paragraph.FontHeight <> 1 Then iParagraph.SetFontSize(style.FontSize * paragraph.FontHeight)
+        If paragraph.TextAlpha <> 1 Then iParagraph.SetOpacity(paragraph.TextAlpha)
 
         If paragraph.OverrideStyleHorizontalAlignment <> Style.HorizontalAlignments.Undefined Then
             iParagraph.SetTextAlignment(ToITextAlignment(paragraph.OverrideStyleHorizontalAlignment))

@@ -12,6 +12,14 @@ Public Class Paragraph
     Public Property OverrideStyleHorizontalAlignment As Style.HorizontalAlignments
 
     Public Property LineSpacing As Single = 1
+    ''' <summary>
+    ''' The text's size as a multiple of its style's font size: 1.5 sets 7 pt text at 10.5 pt.
+    ''' </summary>
+    Public Property FontHeight As Single = 1
+    ''' <summary>
+    ''' The text's opacity, from 0 (unseen) to 1 (opaque, the default): below 1 the text is faded.
+    ''' </summary>
+    Public Property TextAlpha As Single = 1
     Public Sub New(sText As String, sStyle As Style, Optional oOverrideStyleHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Undefined)
         TextContent.Verify(sText)
         Text = sText

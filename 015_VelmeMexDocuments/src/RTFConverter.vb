@@ -225,6 +225,7 @@ Public Class RTFConverter
         ' The braces confine this paragraph's style to it.
         sb.Append("{")
         sb.Append(StyleDefinition(p.Style, , p.OverrideStyleHorizontalAlignment))
+        If p.FontHeight <> 1 Then sb.Append("\fs" & CInt(p.Style.FontSize * p.FontHeight * 2) & " ")
         Dim s As String = ToRTF(p.Text)
         sb.Append(s)
         sb.Append("\par")

@@ -405,7 +405,7 @@ Public Class Table : Inherits Element : Implements IVerifiable
     ''' Προσθέτει ένα νέο κελί στον πίνακα, με δοσμένο χρώμα και οριζόντιο προσανατολισμό.
     ''' </summary>
     ''' <param name="text">Το περιεχόμενο</param>   
-    Public Function AddCell(ByVal text As String, Optional ByVal style As Style = Nothing, Optional ByVal backcolor As System.Drawing.Color = Nothing, Optional ByVal aHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Undefined, Optional ByVal aVerticalAlignment As Style.VerticalAlignments = Style.VerticalAlignments.Top, Optional ByVal colspan As Integer = 1, Optional ByVal rowspan As Integer = 1, Optional ByVal nBorderTop As Single = 0.02, Optional ByVal nBorderBottom As Single = 0.02, Optional ByVal nBorderLeft As Single = 0.02, Optional ByVal nBorderRight As Single = 0.02, Optional ByVal nPaddingTop As Single = 0.05, Optional ByVal nPaddingBottom As Single = 0.05, Optional ByVal nPaddingLeft As Single = 0.05, Optional ByVal nPaddingRight As Single = 0.05, Optional nTextOrientation As Cell.TextOrientations = Cell.TextOrientations.Horizontal, Optional nFixedHeight As Single = -1) As Cell
+    Public Function AddCell(ByVal text As String, Optional ByVal style As Style = Nothing, Optional ByVal backcolor As System.Drawing.Color = Nothing, Optional ByVal aHorizontalAlignment As Style.HorizontalAlignments = Style.HorizontalAlignments.Undefined, Optional ByVal aVerticalAlignment As Style.VerticalAlignments = Style.VerticalAlignments.Top, Optional ByVal colspan As Integer = 1, Optional ByVal rowspan As Integer = 1, Optional ByVal nBorderTop As Single = 0.02, Optional ByVal nBorderBottom As Single = 0.02, Optional ByVal nBorderLeft As Single = 0.02, Optional ByVal nBorderRight As Single = 0.02, Optional ByVal nPaddingTop As Single = 0.05, Optional ByVal nPaddingBottom As Single = 0.05, Optional ByVal nPaddingLeft As Single = 0.05, Optional ByVal nPaddingRight As Single = 0.05, Optional nTextOrientation As Cell.TextOrientations = Cell.TextOrientations.Horizontal, Optional nFixedHeight As Single = -1, Optional FontHeight As Single = 1, Optional ParagraphLineSpacing As Single = 1, Optional textAlpha As Single = 1) As Cell
 
         ' A colour equal to the default Color value counts as not given. If
         ' Cell_ActiveBackColor is also the default, the Cell constructor turns it white.
@@ -425,6 +425,12 @@ Public Class Table : Inherits Element : Implements IVerifiable
         ' -1 means FixedHeight stays at its default of 0.
         If nFixedHeight <> -1 Then c.FixedHeight = nFixedHeight
         c.TextOrientation = nTextOrientation
+        ' The text's size (a multiple of the style's), line spacing and opacity.
+        With CType(c.Content, Paragraph)
+            .FontHeight = FontHeight
+            .LineSpacing = ParagraphLineSpacing
+            .TextAlpha = textAlpha
+        End With
         AddCell(c)
         Return c
     End Function

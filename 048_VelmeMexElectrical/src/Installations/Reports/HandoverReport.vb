@@ -318,7 +318,8 @@ Namespace Installations.Reports
                                         nBorderRight:=0.02,
                                         nPaddingLeft:=0.05,
                                         nPaddingRight:=0.05,
-                                        nPaddingBottom:=0.1)
+                                        nPaddingBottom:=0.1,
+                                        FontHeight:=1.5)
             ' Set after the first header cell so the room cells, the total cells and later cells
             ' without their own alignment are centred.
             roomAndSymbolsTable.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
@@ -339,7 +340,8 @@ Namespace Installations.Reports
                                         nPaddingLeft:=0.05,
                                         nPaddingRight:=0.05,
                                         nPaddingTop:=0.1,
-                                        nPaddingBottom:=0.05)
+                                        nPaddingBottom:=0.05,
+                                        FontHeight:=1.5)
 
             AddMainPageSymbolsTable(roomAndSymbolsTable, roomGroup, isFirstPage)
 
@@ -358,7 +360,7 @@ Namespace Installations.Reports
                                         nBorderTop:=0.02,
                                         nBorderBottom:=0,
                                         nBorderLeft:=0.02, nBorderRight:=0.02,
-                                        nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.1)
+                                        nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.1, FontHeight:=1.5)
             roomAndSymbolsTable.Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
 
             AddRoomsCells(roomAndSymbolsTable, roomGroup)
@@ -373,7 +375,7 @@ Namespace Installations.Reports
                                         nBorderBottom:=0.02,
                                         nBorderLeft:=0.02, nBorderRight:=0.02,
                                         nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingTop:=0.1,
-                                        nPaddingBottom:=0.05)
+                                        nPaddingBottom:=0.05, FontHeight:=1.5)
 
             AddExtraSymbolsPageTable(extraSymbolNames, roomAndSymbolsTable, roomGroup)
 
@@ -390,7 +392,8 @@ Namespace Installations.Reports
                               colspan:=1, rowspan:=2,
                               nBorderLeft:=0.02, nBorderRight:=0.02,
                               nPaddingLeft:=0.05, nPaddingRight:=0.05, nPaddingBottom:=0.05,
-                              nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom).HeightForVerticalText = 2.5
+                              nTextOrientation:=Table.Cell.TextOrientations.VerticalTopBottom,
+                              FontHeight:=1.5).HeightForVerticalText = 2.5
             Next
         End Sub
 

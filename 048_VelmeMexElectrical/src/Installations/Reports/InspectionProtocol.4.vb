@@ -161,7 +161,7 @@ Namespace Installations.Reports
                 ' returns below.
                 .Cell_ActiveHorizontalAlignment = Documents.Style.HorizontalAlignments.Left
                 .AddCell("Παρατηρήσεις : <i>" & Me._IP.OpticalCheckRemarks & "</i>", style:=Arial9,
-                         colspan:=MAX_ROWS_FIRST_PAGE)
+                         colspan:=MAX_ROWS_FIRST_PAGE, ParagraphLineSpacing:=0.8)
                 .KeepTogether = True
             End With
 

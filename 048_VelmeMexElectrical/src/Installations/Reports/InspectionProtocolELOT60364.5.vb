@@ -66,7 +66,7 @@ Namespace Installations.Reports
                 .Cell_ActiveStyle = Arial8
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 ' A span of 9 makes the remarks one full-width last row.
-                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial8, rowspan:=9)
+                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial8, rowspan:=9, textAlpha:=0.8F)
 
                 .KeepTogether = True
 
@@ -137,7 +137,7 @@ Namespace Installations.Reports
                 'Last row.
                 .Cell_ActiveStyle = Arial10
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial9, rowspan:=9)
+                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial9, rowspan:=9, textAlpha:=0.8F)
 
                 .KeepTogether = True
 
