@@ -449,6 +449,20 @@ Namespace Sketches
             Template = 15
             BothProjections = 16
             BackgroundFloor = 17
+            ''' <summary>
+            ''' Other names the electrical symbols use for the two kinds above: a see-through (x-ray), gray
+            ''' or print sketch is Pale, a blueprint, error or move sketch is Preview; their branches colour
+            ''' them as GetProperPenColor2D colours Pale (light gray) and Preview (red).
+            ''' </summary>
+            xraySketch = Pale
+            Gray = Pale
+            Print = Pale
+            blueprintSketch = Preview
+            [Error] = Preview
+            Move = Preview
+            ''' <summary>An element's elevation view and its detailed drawing.</summary>
+            Elevation = 18
+            Detailed = 19
         End Enum
 
         ''' <summary>

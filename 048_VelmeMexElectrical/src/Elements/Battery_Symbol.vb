@@ -313,9 +313,9 @@ Namespace Elements
                 End If
                 ' Checked after selection, so xray and blueprint colours override the selection
                 ' green.
-                If sketchType = Architectural.Sketches.Sketcher2D.SketchType.Pale Then
+                If sketchType = Architectural.Sketches.Sketcher2D.SketchType.xraySketch Then
                     Legendcolor = Drawing.Color.LightGray
-                ElseIf sketchType = Architectural.Sketches.Sketcher2D.SketchType.Preview Then
+                ElseIf sketchType = Architectural.Sketches.Sketcher2D.SketchType.blueprintSketch Then
                     Legendcolor = Drawing.Color.Red
                 End If
                 Dim legendFigs As List(Of vdFigure) = CommonSketches.GetLegendFigures(Document, LegendPoint, Me.Name, LegendInfoLines, LegendTextHeight, LegendWidth, LegendAngle.DToR(), Legendcolor)
@@ -373,10 +373,10 @@ Namespace Elements
 
             ' Same order as the legend: the sketch type wins over selection, and the fill turns
             ' white.
-            If sketchType = Architectural.Sketches.Sketcher2D.SketchType.Pale Then
+            If sketchType = Architectural.Sketches.Sketcher2D.SketchType.xraySketch Then
                 Linecolor = Drawing.Color.LightGray
                 FillColor = Drawing.Color.White
-            ElseIf sketchType = Architectural.Sketches.Sketcher2D.SketchType.Preview Then
+            ElseIf sketchType = Architectural.Sketches.Sketcher2D.SketchType.blueprintSketch Then
                 Linecolor = Drawing.Color.Red
                 FillColor = Drawing.Color.White
             End If

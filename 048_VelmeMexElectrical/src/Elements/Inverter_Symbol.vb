@@ -426,9 +426,9 @@ Namespace Elements
                 ' Selection green is set first, so the Gray and Error colours below take priority
                 ' over it on the legend.
                 If selected Then setColor = Color.FromArgb(0, 255, 0)
-                If sketchType = Sketcher2D.SketchType.Pale Then
+                If sketchType = Sketcher2D.SketchType.Gray Then
                     setColor = Color.LightGray
-                ElseIf sketchType = Sketcher2D.SketchType.Preview Then
+                ElseIf sketchType = Sketcher2D.SketchType.Error Then
                     setColor = Color.Red
                 End If
 
@@ -486,10 +486,10 @@ Namespace Elements
             ' Selection only changes the fill; the outline stays black. Gray and Error sketches
             ' reset the fill to white, which overrides selection.
             If selected Then setFillColor = Color.FromArgb(0, 255, 0)
-            If sketchType = Sketcher2D.SketchType.Pale Then
+            If sketchType = Sketcher2D.SketchType.Gray Then
                 setColor = Color.LightGray
                 setFillColor = Color.White
-            ElseIf sketchType = Sketcher2D.SketchType.Preview Then
+            ElseIf sketchType = Sketcher2D.SketchType.Error Then
                 setColor = Color.Red
                 setFillColor = Color.White
             End If

@@ -570,9 +570,9 @@ Namespace Elements
                 Dim col = Color.Black
                 If selected Then col = Color.FromArgb(0, 255, 0)
                 ' The Print and Move colours override the selection green.
-                If sketchType = Sketcher2D.SketchType.Pale Then
+                If sketchType = Sketcher2D.SketchType.Print Then
                     col = Color.LightGray
-                ElseIf sketchType = Sketcher2D.SketchType.Preview Then
+                ElseIf sketchType = Sketcher2D.SketchType.Move Then
                     col = Color.Red
                 End If
                 Dim legend_figs As List(Of vdFigure) = Drawings.CommonSketches.GetLegendFigures(
@@ -606,10 +606,10 @@ Namespace Elements
                 BrushColor = Color.FromArgb(0, 255, 0)
             End If
             ' Print and Move sketches ignore selection and fill modules white.
-            If sketchType = Sketcher2D.SketchType.Pale Then
+            If sketchType = Sketcher2D.SketchType.Print Then
                 PenColor = Color.LightGray
                 BrushColor = Color.White
-            ElseIf sketchType = Sketcher2D.SketchType.Preview Then
+            ElseIf sketchType = Sketcher2D.SketchType.Move Then
                 PenColor = Color.Red
                 BrushColor = Color.White
             End If

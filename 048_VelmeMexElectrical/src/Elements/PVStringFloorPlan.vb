@@ -753,7 +753,7 @@ Public Class PVStringFloorPlan
     Public Overrides Function GetOutline(Document As vdDocument, color As Drawing.Color,
                                          mouseDownPoint As aPoint) As List(Of vdFigure)
         ' The outline is the full 2D sketch. The color and mouseDownPoint arguments are not used.
-        Return GetSketch(Document, False, Sketcher2D.SketchType.Normal).Figures
+        Return GetSketch(Document, False, Sketcher2D.SketchType.Elevation).Figures
     End Function
 
     Public ReadOnly Property PanelWidth As Double

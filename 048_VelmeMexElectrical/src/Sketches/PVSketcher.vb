@@ -19,7 +19,7 @@ Namespace Sketches
 
         Public Shared Function GetPvString2DSketchPdf(pvstring As Elements.PVStringFloorPlan, floor As Floor) As String
             Dim docComp As New vdDocumentComponent
-            Dim figures = pvstring.GetSketch(docComp.Document, False, Sketcher2D.SketchType.Normal).Figures.ToArray()
+            Dim figures = pvstring.GetSketch(docComp.Document, False, Sketcher2D.SketchType.Detailed).Figures.ToArray()
             ' The box is measured before the north arrow is added, so it covers only the string's
             ' figures and the arrow sits one unit below their bottom center.
             Dim bBox As Box = vdUtil.Figures.GetBoundingBox(figures)

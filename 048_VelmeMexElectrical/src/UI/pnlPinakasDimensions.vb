@@ -217,7 +217,7 @@ Partial Public Class pnlPinakasDimensions
 
           End If
         ' This panel does nothing for PrintAll; EnableDisableTools hides that tool.
-        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.Cancel
+        Case Applications.WindowsForms.Printing.frmPrintPreview.Result.PrintAll
         ' Continue keeps the edited settings without printing or saving.
         Case Applications.WindowsForms.Printing.frmPrintPreview.Result.SaveSettingsDontPrint
           ActivePinakas.Dimensions.PrintSettings = VelmeMex.Reflection.CopyUtil.GetCopy(pfm.PrintSettings)

@@ -104,6 +104,8 @@ Public Class frmPrintPreview
         OKPrint = 1
         Cancel = 2
         SaveSettingsDontPrint = 3
+        ''' <summary>Print every sheet at once; a panel with no such job does nothing for it.</summary>
+        PrintAll = 4
     End Enum
 
     Public ReadOnly Property FullDocument As VectorDraw.Professional.vdObjects.vdDocument
