@@ -114,6 +114,14 @@ Public MustInherit Class Tool
         Regular = Normal
         Medium = Normal
         Small_16 = Normal
+        ''' <summary>
+        ''' More names the electrical tools use: the ribbon's largest size is Large, so XLarge is Large;
+        ''' medium items, with or without their small image, are Normal.
+        ''' </summary>
+        XLarge = Large
+        MediumItem = Normal
+        MediumItemSmallImage = Normal
+        SmallMedium = Normal
     End Enum
 
     Protected _Size As ToolSize

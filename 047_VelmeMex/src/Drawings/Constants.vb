@@ -117,6 +117,14 @@ Public Class Constants
       [Default] = ByLayer
       ''' <summary>The program's own black for texts on previews: the black pen.</summary>
       TiBlack = Black
+      ''' <summary>
+      ''' Pens of the engine's 256-colour palette the electrical drawings name: sky blue (0, 191, 255),
+      ''' dark orange (204, 102, 0), green-yellow (191, 255, 0) and lagoon blue (0, 204, 204).
+      ''' </summary>
+      BlueSky = 140
+      DarkOrange = 32
+      GreenYellow = 60
+      BlueLagoon = 132
   End Enum
 
   ''' <remarks>

@@ -221,6 +221,13 @@ Public Enum CursorType
     LittleSquareCursor = OverGrip
     CloseEnough = Magnet
     TrimExtendPipe = Pencil
+    ''' <summary>Cursors the electrical tools ask for by name: drawing equipment, a cross, a polyline
+    ''' (Pencil), the small pointer (Arrow), moving a panel (MovingObject).</summary>
+    DrawEquipment = Pencil
+    CURSOR_CROSS = Pencil
+    DRAW_PLINE = Pencil
+    Micro = Arrow
+    MovePanel = MovingObject
 End Enum
 
 End Namespace

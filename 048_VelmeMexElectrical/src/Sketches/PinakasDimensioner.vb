@@ -59,7 +59,7 @@ Namespace Sketches
 
             Public Shared ReadOnly Property LINE_COLOR As PenColors
                 Get
-                    Return PenColors.Lime
+                    Return PenColors.GreenYellow
                 End Get
             End Property
 

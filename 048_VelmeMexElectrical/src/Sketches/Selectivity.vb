@@ -57,7 +57,7 @@ Public Class Selectivity
         Dim pt As New Point(40, 65)
         Chart.Draw(OverCurrentCurves,
                    New List(Of SelectivityFigure),
-                   Drawings.Charts.Legend.Placements.OutsideRight_TopAlignment,
+                   Drawings.Charts.Legend.Placements.BottomOutsideRight,
                    doc,
                    Project.ElectricalSettings.PPCSupply.ADDFuseCurve,
                    Project.ElectricalSettings.PPCSupply.PPC_In_FuseLink,

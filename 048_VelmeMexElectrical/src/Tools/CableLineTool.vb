@@ -37,7 +37,7 @@ Class CableLineTool
     Public Event UpdateVisualisedToolset As Architectural.Tools.ITool.UpdateVisualisedToolsetEventHandler Implements Architectural.Tools.ITool.UpdateVisualisedToolset
     Public Event Deactivate(ByVal Selection As List(Of Element)) Implements Architectural.Tools.ITool.Deactivate
 
-    Private _MouseCursor As CursorType = CursorType.Pencil
+    Private _MouseCursor As CursorType = CursorType.CURSOR_CROSS
     Private _StatusLabel As System.Windows.Forms.Label
     Private document As vdDocument
     Private _vd As vdFramedControl
@@ -150,7 +150,7 @@ Class CableLineTool
         Dim tool As OptionButton = Nothing
         Select Case _Mode
             Case Mode.CreateLine
-                SetCursor(CursorType.Pencil)
+                SetCursor(CursorType.DRAW_PLINE)
                 tool = Toolset.GetTool("CreateCable")
             Case Mode.AddVertex
                 SetCursor(CursorType.AddPlineVertex)
@@ -243,7 +243,7 @@ Class CableLineTool
         _CableLine.PenWidth = _Project.ToolSettings.CableLinePenWidth
         _CableLine.LineType = _Project.ToolSettings.CableLineType
         _StatusLabel.Text = _Strings.LocalizedString("CreateNewCableLine")
-        SetCursor(CursorType.Pencil)
+        SetCursor(CursorType.DRAW_PLINE)
         _Points.Clear()
         For Each rInfo In _RoomInfo.Values
             rInfo.LockedStibada = Nothing
@@ -346,7 +346,7 @@ Class CableLineTool
         Tab.Groups.Add(Group)
         Dim pCableTools As New PopupMenu("CableToolMode", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png")
 
-        Dim CreateCableButton As New OptionButton("CreateCable", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png", "CableMode", Tool.ToolSize.Large, "", Nothing, True)
+        Dim CreateCableButton As New OptionButton("CreateCable", _Strings.LocalizedString("Tool_CreateCable"), _Strings.LocalizedString("Tooltip_CreateCable"), "drawings\pline-16.png", "drawings\pline-32.png", "CableMode", Tool.ToolSize.XLarge, "", Nothing, True)
         pCableTools.Tools.Add(CreateCableButton)
         Dim CableAddVertexButton As New OptionButton(Key:="CableAddVertex", Caption:=_Strings.LocalizedString("Tool_AddVertex"), ToolTip:=_Strings.LocalizedString("Tooltip_AddVertex"), IconSmall:="drawings\pline-vertex_add-16.png", IconLarge:="drawings\pline-vertex_add-32.png", OptionGroup:="CableMode")
         pCableTools.Tools.Add(CableAddVertexButton)
@@ -389,8 +389,8 @@ Class CableLineTool
         tSet.Ribbon.Tabs.Add(Tab)
         Dim Group As New RibbonGroup(Key:="GroupEditCableLine", Caption:=_Strings.LocalizedString("CableLine"))
         Tab.Groups.Add(Group)
-        Group.AddTool("CableAddVertexBtn", _Strings.LocalizedString("Tool_AddVertex"), _Strings.LocalizedString("Tooltip_AddVertex"), Tool.ToolType.Button, "drawings\pline-vertex_add-16.png", "drawings\pline-vertex_add-32.png", Tool.ToolSize.Large)
-        Group.AddTool("CableDeleteVertexBtn", _Strings.LocalizedString("Tool_DeleteVertex"), _Strings.LocalizedString("Tooltip_DeleteVertex"), Tool.ToolType.Button, "drawings\pline-vertex_delete-16.png", "drawings\pline-vertex_delete-32.png", Tool.ToolSize.Large)
+        Group.AddTool("CableAddVertexBtn", _Strings.LocalizedString("Tool_AddVertex"), _Strings.LocalizedString("Tooltip_AddVertex"), Tool.ToolType.Button, "drawings\pline-vertex_add-16.png", "drawings\pline-vertex_add-32.png", Tool.ToolSize.XLarge)
+        Group.AddTool("CableDeleteVertexBtn", _Strings.LocalizedString("Tool_DeleteVertex"), _Strings.LocalizedString("Tooltip_DeleteVertex"), Tool.ToolType.Button, "drawings\pline-vertex_delete-16.png", "drawings\pline-vertex_delete-32.png", Tool.ToolSize.XLarge)
 
         Return tSet
     End Function
@@ -1230,7 +1230,7 @@ Class CableLineTool
         ' The threshold is in screen pixels converted to drawing units, so it stays the same size
         ' on screen. Example: 8 pixels at a pixel size of 0.01 gives 0.08.
         Dim lSensitivity As Double = _Project.Building.DefaultValues.PointProximityThresholdPixels * document.ActiveLayOut.PixelSize
-        SetCursor(CursorType.Pencil)
+        SetCursor(CursorType.DRAW_PLINE)
         If _SuggestedPath IsNot Nothing AndAlso _SuggestedPath.IsSelectPoint(ret) Then
             SetCursor(CursorType.Pan)
             ret.Type = aPoint.PointType.SuggestedPath

@@ -49,7 +49,7 @@ Friend Class EquipmentTool
 
 #Region "Fields"
 
-    Private _MouseCursor As CursorType = CursorType.Pencil
+    Private _MouseCursor As CursorType = CursorType.DrawEquipment
     Private _Name As String
     Private _StatusLabel As System.Windows.Forms.Label
 

@@ -579,7 +579,7 @@ Public Class PV_StringTool
 	End Function
 
 	Private Function GetActionDrawFigures_Move(pt As aPoint) As List(Of vdPrimaries.vdFigure)
-		SetCursor(CursorType.MovingObject)
+		SetCursor(CursorType.MovePanel)
 		If mouseDownPoint Is Nothing Then Return GetActionDrawFigures_Move_NoMouseDown(pt)
 		Return GetActionDrawFigures_Move_MouseDown(pt)
 	End Function

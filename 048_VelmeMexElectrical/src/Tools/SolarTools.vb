@@ -55,17 +55,17 @@ Namespace Tools
             Dim rg As New RibbonGroup("GroupSolarTools", SimpleLocalization.L("Solar tools", "Ηλιακά εργαλεία"))
 
             rg.AddTool(New Label("LabelLocationInfo", solardate.LatitudeShortLabel, solardate.LatitudeLabel))
-            rg.Tools.Add(New Button("PrevDayOfYear", "", SimpleLocalization.L("Previous day of year", "Προηγούμενη μέρα του έτους"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.Medium, "DayOfYear", True, True))
+            rg.Tools.Add(New Button("PrevDayOfYear", "", SimpleLocalization.L("Previous day of year", "Προηγούμενη μέρα του έτους"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.MediumItemSmallImage, "DayOfYear", True, True))
             ' Offers 365 days with no leap day. Prev and Next wrap within that range.
             Dim comboDayOfYear = New Combobox("ComboDayOfYear", Combobox.ComboboxStyle.DropDownList, Enumerable.Range(1, 365).ToList.Select(Function(d) New ComboboxItem(d, d.ToString, "")).ToList, 50) With {.Value = project.Building.SolarSettings.DayOfYear, .ButtonGroup = "DayOfYear", .Tooltip = SimpleLocalization.L("# day of the year", "# ημέρα του έτους")}
             rg.Tools.Add(comboDayOfYear)
-            rg.Tools.Add(New Button("NextDayOfYear", "", SimpleLocalization.L("Next day of year", "Επόμενη μέρα του έτους"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.Medium, "DayOfYear", True, True))
-            rg.Tools.Add(New StateButton("CheckDrawShadings", "", SimpleLocalization.L("Sketch shadings", "Σχεδίασε σκιάσεις"), "Architectural\panel_shade_16.png", "Architectural\panel_shade_16.png", Tool.ToolSize.Medium, "", Nothing, False) With {.Checked = project.Building.SolarSettings.SketchSolarShadings, .ButtonGroup = "Shade"})
+            rg.Tools.Add(New Button("NextDayOfYear", "", SimpleLocalization.L("Next day of year", "Επόμενη μέρα του έτους"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.MediumItemSmallImage, "DayOfYear", True, True))
+            rg.Tools.Add(New StateButton("CheckDrawShadings", "", SimpleLocalization.L("Sketch shadings", "Σχεδίασε σκιάσεις"), "Architectural\panel_shade_16.png", "Architectural\panel_shade_16.png", Tool.ToolSize.MediumItem, "", Nothing, False) With {.Checked = project.Building.SolarSettings.SketchSolarShadings, .ButtonGroup = "Shade"})
             rg.Tools.Add(New PopupColorPicker("ShadeColor", "", SimpleLocalization.L("Shade color", "Χρώμα σκιάς"), "", "", "", project.Building.SolarSettings.ShadeColor) With {.ButtonGroup = "Shade"})
 
-            rg.Tools.Add(New Button("PrevMonth", "", SimpleLocalization.L("Previous month", "Προηγούμενος μήνας"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.Medium, "", True, True))
-            rg.Tools.Add(New Button("PrevDay", "", SimpleLocalization.L("Previous day", "Προηγούμενη μέρα"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.Medium, "", True, True))
-            rg.Tools.Add(New Button("PrevHour", "", SimpleLocalization.L("Previous hour", "Προηγούμενη ώρα"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.Medium, "", True, True))
+            rg.Tools.Add(New Button("PrevMonth", "", SimpleLocalization.L("Previous month", "Προηγούμενος μήνας"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.MediumItem, "", True, True))
+            rg.Tools.Add(New Button("PrevDay", "", SimpleLocalization.L("Previous day", "Προηγούμενη μέρα"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.MediumItem, "", True, True))
+            rg.Tools.Add(New Button("PrevHour", "", SimpleLocalization.L("Previous hour", "Προηγούμενη ώρα"), "Common\arrow_state_blue_left.png", "", Tool.ToolSize.MediumItem, "", True, True))
 
             ' IIf returns Object, so CInt is needed to assign the enum. Any language other than
             ' "greek", in any letter case, gets English month names.
@@ -79,9 +79,9 @@ Namespace Tools
             Dim comboHour As New Combobox("ComboHour", Combobox.ComboboxStyle.DropDownList, GetComboHourItemsForSolarDay(solardate.DayOfYear), 80) With {.Value = solardate.Time, .Tooltip = SimpleLocalization.L("Hour", "Ώρα")}
             rg.Tools.Add(comboHour)
 
-            rg.Tools.Add(New Button("NextMonth", "", SimpleLocalization.L("Next month", "Επόμενος μήνας"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.Medium, "", True, True))
-            rg.Tools.Add(New Button("NextDay", "", SimpleLocalization.L("Next day", "Επόμενη μέρα"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.Medium, "", True, True))
-            rg.Tools.Add(New Button("NextHour", "", SimpleLocalization.L("Next hour", "Επόμενη ώρα"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.Medium, "", True, True))
+            rg.Tools.Add(New Button("NextMonth", "", SimpleLocalization.L("Next month", "Επόμενος μήνας"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.MediumItem, "", True, True))
+            rg.Tools.Add(New Button("NextDay", "", SimpleLocalization.L("Next day", "Επόμενη μέρα"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.MediumItem, "", True, True))
+            rg.Tools.Add(New Button("NextHour", "", SimpleLocalization.L("Next hour", "Επόμενη ώρα"), "Common\arrow_state_blue_right.png", "", Tool.ToolSize.MediumItem, "", True, True))
 
             rg.AddTool(New Label("LabelAltitude", solardate.AltitudeShortLabel, solardate.AltitudeLabel) With {.IsFirstInGroup = True})
             rg.AddTool(New Label("LabelAzimuth", solardate.AzimuthShortLabel, solardate.AzimuthLabel))

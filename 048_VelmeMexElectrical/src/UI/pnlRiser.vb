@@ -369,7 +369,7 @@ Public Class pnlRiser
     ' These view settings are applied after every redraw of the riser diagram.
     _pnlDistribution.VdDocument.ShowUCSAxis = False
     _pnlDistribution.VdDocument.ActiveLayOut.BkColorEx = Color.White
-    _pnlDistribution.SetVdCursor(CursorType.Arrow)
+    _pnlDistribution.SetVdCursor(CursorType.Micro)
     _pnlDistribution.VdDocument.EnableAutoGripOn = False
 
     Me.Cursor = Cursors.Default

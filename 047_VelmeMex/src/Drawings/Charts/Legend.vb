@@ -162,6 +162,9 @@ Namespace Drawings.Charts
                     ' Sits 10 drawing units plus the margin above the chart, right-aligned to the
                     ' chart edge.
                     LegendLocation = New Point(ChartWidth - LegendBox.Width, ChartHeight + _Margin + 10)
+                Case Placements.BottomOutsideRight
+                    ' Sits as far below the chart as OutsideTop_RightAlignment sits above it.
+                    LegendLocation = New Point(ChartWidth - LegendBox.Width, -LegendBox.Height - _Margin - 10)
                 Case Placements.OutsideRight_TopAlignment
                     LegendLocation = New Point(ChartWidth + _Margin, ChartHeight)
             End Select
@@ -178,6 +181,8 @@ Namespace Drawings.Charts
             OutsideRight_TopAlignment = 4
             ''' <summary>Inside the axes, in their top-left corner.</summary>
             InsideTopLeft = 5
+            ''' <summary>Outside the axes, below them, right-aligned to the chart edge.</summary>
+            BottomOutsideRight = 6
             AutoSelect = 10
         End Enum
         Public Property Placement As Legend.Placements

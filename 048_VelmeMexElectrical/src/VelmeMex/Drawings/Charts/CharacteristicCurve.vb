@@ -86,7 +86,7 @@ Namespace Global.VelmeMex.Drawings.Charts
 
                         Dim pl1 = Document.CreateLine(True, Constants.PenColors.ByBlock, 0, "", p3, p4, Constants.LineTypes.SOLID)
                         FiguresGroup.AddFigure(pl1)
-                        Dim pt1 = Document.CreateText(True, _AdditionalTag, p4, _Chart.Axes.AxesValuesTextHeight, 0, Constants.PenColors.Cyan, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerBottom, "0", 0)
+                        Dim pt1 = Document.CreateText(True, _AdditionalTag, p4, _Chart.Axes.AxesValuesTextHeight, 0, Constants.PenColors.BlueLagoon, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerBottom, "0", 0)
                         ' Overrides the BlueLagoon pen so the label takes the curve's colour.
                         pt1.PenColor.SystemColor = _PenColor
                         FiguresGroup.AddFigure(pt1)
@@ -103,7 +103,7 @@ Namespace Global.VelmeMex.Drawings.Charts
                         FiguresGroup.AddFigure(pl1)
                         ' The label starts half a text height past the leader end and is centred
                         ' on its height.
-                        Dim pt1 = Document.CreateText(True, _AdditionalTag, New gPoint(p2.x + _Chart.Axes.AxesValuesTextHeight / 2, p2.y), _Chart.Axes.AxesValuesTextHeight, 0, Constants.PenColors.Cyan, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerCen, "0", 0)
+                        Dim pt1 = Document.CreateText(True, _AdditionalTag, New gPoint(p2.x + _Chart.Axes.AxesValuesTextHeight / 2, p2.y), _Chart.Axes.AxesValuesTextHeight, 0, Constants.PenColors.BlueLagoon, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVerCen, "0", 0)
                         pt1.PenColor.SystemColor = _PenColor
                         FiguresGroup.AddFigure(pt1)
                     End If
