@@ -46,6 +46,12 @@ Public Class RibbonGroup
         End Get
     End Property
 
+    ''' <summary>
+    ''' The infrastructure (discipline) whose tools the group holds, e.g. "Power" or
+    ''' "Communications"; empty for a group of no one discipline.
+    ''' </summary>
+    Public Property InfraOwner As String = ""
+
     Public Property Caption As String
         Get
             Return _Caption

@@ -176,6 +176,15 @@ Partial Public Class Building
     End Property
 
     ''' <summary>
+    ''' The building's legends: each floor holds one, in the order of the floors.
+    ''' </summary>
+    Public ReadOnly Property Legends As IEnumerable(Of FloorLegend)
+        Get
+            Return _Floors.Select(Function(f) f.Legend)
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Enumerable elements of Floor
     ''' </summary>
     ''' <value></value>

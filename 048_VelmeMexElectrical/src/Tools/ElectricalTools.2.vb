@@ -59,7 +59,7 @@ Partial Public Class ElectricalTools
     Private Function GetLowerPowerGroup() As RibbonGroup
 
         ' _Strings must already be assigned, since the caption is looked up here.
-        Dim g As New RibbonGroup("GroupCommunications", _Strings.LocalizedString("GroupCommunications"))
+        Dim g As New RibbonGroup("GroupCommunications", _Strings.LocalizedString("GroupCommunications")) With {.InfraOwner = "Communications"}
 
         With g.Tools
             ' One category feeds the key, the caption and both image arguments. Keep all four in
@@ -122,7 +122,7 @@ Partial Public Class ElectricalTools
     ''' caption is a fixed text and is not localized.
     ''' </summary>
     Private Function GetKNXGroup() As RibbonGroup
-        Dim g As New RibbonGroup("GroupEIBA", "EIBA/KNX")
+        Dim g As New RibbonGroup("GroupEIBA", "EIBA/KNX") With {.InfraOwner = "EIBA"}
         With g.Tools
             .Add(New StateButton(String.Format("{0}Tool", Enumerations.SymbolCategory.EIBA_Sensors), "",
             Libraries.SymbolGroup.ToolName(Enumerations.SymbolCategory.EIBA_Sensors),
@@ -169,7 +169,7 @@ Partial Public Class ElectricalTools
     ''' that have fixed keys.
     ''' </summary>
     Private Function GetNetMeteringGroup() As RibbonGroup
-        Dim g As New RibbonGroup("GroupNetMetering", "Net metering (Add-on)")
+        Dim g As New RibbonGroup("GroupNetMetering", "Net metering (Add-on)") With {.InfraOwner = "NetMetering"}
 
         ' The PV button images come from the product manager by product category, not from the
         ' symbol libraries. A different image for a category there changes these buttons too.

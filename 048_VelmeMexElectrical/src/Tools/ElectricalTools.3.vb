@@ -196,7 +196,7 @@ Partial Public Class ElectricalTools
 
         ' Collects every tool key owned by the Power, NetMetering, Communications and EIBA groups.
         ' These are the symbol tools this class can create by name.
-        Dim symbols = ExtraEditor2DTools.Where(Function(t) {"Power", "NetMetering", "Communications", "EIBA"}.Any(Function(item) t.Key = "Group" & item)).SelectMany(Function(t) t.Tools).Select(Function(t1) t1.Key).ToList
+        Dim symbols = ExtraEditor2DTools.Where(Function(t) {"Power", "NetMetering", "Communications", "EIBA"}.Any(Function(item) t.InfraOwner = item)).SelectMany(Function(t) t.Tools).Select(Function(t1) t1.Key).ToList
 
         ' Unlike the dictionary lookup above, this match against the symbol keys is
         ' case-sensitive. An unknown name gives Nothing rather than an exception.

@@ -268,7 +268,7 @@ Namespace Tools
                     ' Legends without a floor are excluded first, because legend.Floor is used
                     ' below.
                     Dim DirtyLegends As IEnumerable(Of FloorLegend) =
-                            From legend As FloorLegend In Building.Floors.Select(Function(f) f.Legend).Where(Function(l) l.Floor IsNot Nothing).Distinct
+                            From legend As FloorLegend In Building.Legends.Where(Function(l) l.Floor IsNot Nothing).Distinct
                             Where legend.TargetNodes.Contains(nodeType)
                             Let objects As List(Of Object) = legend.GetLegendableObjects(nodeType)
                             Let changes As List(Of Object) = objects.Intersect(ChangedObjects).ToList

@@ -92,7 +92,7 @@ Namespace Tools
 		Private Function GetHighPowerGroup() As WindowsForms.Toolsets.RibbonGroup
 			' "GroupPower" is used both as the group key and as the localization key for its
 			' caption.
-			Dim _Group As New WindowsForms.Toolsets.RibbonGroup("GroupPower", _Strings.LocalizedString("GroupPower"))
+			Dim _Group As New WindowsForms.Toolsets.RibbonGroup("GroupPower", _Strings.LocalizedString("GroupPower")) With {.InfraOwner = "Power"}
 			' Only the PV inverter button below uses this image.
 			Dim SmallIcon As String = VelmeMex.Products.Manager.Instance.ImageName(VelmeMex.Products.Categories.PVInverters)
 

@@ -23,6 +23,17 @@ Namespace UI
         Property ActiveModel As Products.Model
 
         ''' <summary>
+        ''' The products panel (library or project) that holds this panel: its family, units,
+        ''' language and clipboard.
+        ''' </summary>
+        Property pnlProducts As IProductsContainer
+
+        ''' <summary>
+        ''' The models selected in the panel, the active one included.
+        ''' </summary>
+        ReadOnly Property SelectedModels As List(Of Products.Model)
+
+        ''' <summary>
         ''' Performes a requested action.
         ''' </summary>
         ''' <param name="cmd">The command to execute.</param>

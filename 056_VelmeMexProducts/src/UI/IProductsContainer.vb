@@ -22,6 +22,11 @@ Namespace UI
         ReadOnly Property Units As Units
 
         ''' <summary>
+        ''' The language the models are shown in.
+        ''' </summary>
+        ReadOnly Property Language As String
+
+        ''' <summary>
         ''' The node of the products tree the user has selected.
         ''' </summary>
         ReadOnly Property SelectedNode As System.Windows.Forms.TreeNode

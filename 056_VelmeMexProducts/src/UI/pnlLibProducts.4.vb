@@ -231,7 +231,7 @@ Namespace UI
 				Return _units
 			End Get
 		End Property
-		ReadOnly Property Language As String
+		ReadOnly Property Language As String Implements IProductsContainer.Language
 			Get
 				Return Application.Current.Language
 			End Get

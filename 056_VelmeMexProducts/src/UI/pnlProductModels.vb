@@ -25,7 +25,7 @@ Namespace UI
 Public Class pnlProductModels
     Implements IModelMainPanel, IRaisesGenericEvent, IReceivesActions, WindowsForms.ILocalizable
 
-    Public Property pnlProducts As IProductsContainer
+    Public Property pnlProducts As IProductsContainer Implements IModelMainPanel.pnlProducts
 
     Private WithEvents _xModels As XGrid
     Private WithEvents _xControls As XControlList
@@ -91,7 +91,7 @@ Public Class pnlProductModels
     End Property
 
 
-    Public ReadOnly Property SelectedModels() As List(Of Model)
+    Public ReadOnly Property SelectedModels() As List(Of Model) Implements IModelMainPanel.SelectedModels
         Get
             Dim result As New List(Of Model)
             Dim it = Me.GridModels.Selected.Rows.GetEnumerator

@@ -86,6 +86,15 @@ Namespace UI
             End Get
         End Property
 
+        ''' <summary>
+        ''' The program's language, which the project's products are shown in.
+        ''' </summary>
+        Public ReadOnly Property Language As String Implements IProductsContainer.Language
+            Get
+                Return Application.Current.Language
+            End Get
+        End Property
+
         Public Property CurrentModel As Model
             Get
                 If ActiveModelMainPanel Is Nothing Then Return Nothing

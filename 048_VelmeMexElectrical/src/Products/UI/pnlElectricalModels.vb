@@ -16,7 +16,7 @@ Public Class pnlElectricalModels
     Implements IReceivesActions
     Implements VelmeMex.WindowsForms.ILocalizable
 
-    Public Property pnlProducts As VelmeMex.Products.UI.IProductsContainer
+    Public Property pnlProducts As VelmeMex.Products.UI.IProductsContainer Implements VelmeMex.Products.UI.IModelMainPanel.pnlProducts
     Private WithEvents _xModels As WindowsForms.XGrid
     Private WithEvents _xControls As WindowsForms.XControlList
 
@@ -104,7 +104,7 @@ Public Class pnlElectricalModels
     ''' <summary>
     ''' List of selected models
     ''' </summary>
-    Public ReadOnly Property SelectedModels As List(Of VelmeMex.Products.Model)
+    Public ReadOnly Property SelectedModels As List(Of VelmeMex.Products.Model) Implements VelmeMex.Products.UI.IModelMainPanel.SelectedModels
         Get
             Dim lm As New List(Of Model)
             For Each r In Me.GridModels.Selected.Rows
@@ -172,7 +172,7 @@ Public Class pnlElectricalModels
             Me._xModels.AllowRowReorder = True
             Me._xModels.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(True)
             Me._xModels.Datasource = Manager.Instance.GetModelsDatasource(pnlProducts.CurrentTable)
-            Me._xModels.Localize(VelmeMex.Applications.Application.Current.Language, True)
+            Me._xModels.Localize(pnlProducts.Language, True)
             ' Groups are cleared first so that repeated updates do not stack duplicate groupings.
             Grids.ClearGroups(Me.GridModels.DisplayLayout)
             For Each p In pnlProducts.CurrentTable.ModelGroupProperties

@@ -27,7 +27,7 @@ Public Class pnlHeatingModels
     Public Event GenericEvent(ByVal sender As Object, ByVal Type As String, ByRef args As Object) Implements IRaisesGenericEvent.GenericEvent
     Public Event AfterModelSelected As IModelMainPanel.AfterModelSelectedEventHandler Implements IModelMainPanel.AfterModelSelected
 
-    Public Property pnlProducts As IProductsContainer
+    Public Property pnlProducts As IProductsContainer Implements IModelMainPanel.pnlProducts
 
     Public Property ActiveModel As Model Implements IModelMainPanel.ActiveModel
         Get
@@ -44,7 +44,7 @@ Public Class pnlHeatingModels
         End Set
     End Property
 
-    ReadOnly Property SelectedModels As List(Of Model)
+    ReadOnly Property SelectedModels As List(Of Model) Implements IModelMainPanel.SelectedModels
         Get
             Dim retVal As New List(Of Model)
             Dim Ctr As UltraGridRow
@@ -103,7 +103,7 @@ Public Class pnlHeatingModels
 
             ΧModels.Datasource = Manager.Instance.GetModelsDatasource(pnlProducts.CurrentTable)
 
-            ΧModels.Localize(VelmeMex.Applications.Application.Current.Language, True)
+            ΧModels.Localize(pnlProducts.Language, True)
 
             ClearGroups(GridModels.DisplayLayout)
             For Each grp As Triple(Of String, String(), System.Drawing.Color) In pnlProducts.CurrentTable.ModelGroupProperties

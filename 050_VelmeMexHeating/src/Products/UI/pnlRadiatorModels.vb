@@ -22,7 +22,7 @@ Namespace Products.UI
 Public Class pnlRadiatorModels
     Implements IModelMainPanel, IRaisesGenericEvent, IReceivesActions, ILocalizable
 
-    Public Property pnlProducts As IProductsContainer
+    Public Property pnlProducts As IProductsContainer Implements IModelMainPanel.pnlProducts
     ''' <summary>
     ''' These fixed settings are shared by RadConSettings and UpdateSketch. Changing them changes
     ''' every sketch drawn from this panel.
@@ -90,7 +90,7 @@ Public Class pnlRadiatorModels
     ''' Selected rows come first. The active model is appended only if it is not already selected,
     ''' so a lone active row still counts.
     ''' </summary>
-    Public ReadOnly Property SelectedModels As List(Of Model)
+    Public ReadOnly Property SelectedModels As List(Of Model) Implements IModelMainPanel.SelectedModels
         Get
             Dim lista As New List(Of Model)
             Dim enu As Infragistics.Win.UltraWinGrid.RowEnumerator = GridModels.Selected.Rows.GetEnumerator()
@@ -283,7 +283,7 @@ Public Class pnlRadiatorModels
         _xModels.AllowRowReorder = True
         _xModels.Datasource = Manager.Instance.GetModelsDatasource(pnlProducts.CurrentTable)
         _xModels.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(True)
-        _xModels.Localize(VelmeMex.Applications.Application.Current.Language)
+        _xModels.Localize(pnlProducts.Language)
 
 
         ' Groups are rebuilt from the current table on every update.
