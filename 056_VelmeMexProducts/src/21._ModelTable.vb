@@ -964,6 +964,8 @@ Public MustInherit Class ModelTable
         IsUniqueFamilyLVTransformer
         IsUniqueFamilyMVTransformer
         IsUsedInFloorSystems
+        ''' <summary>The table is the project's last table of DC generators.</summary>
+        CannotRemoveBecauseItIsTheLastDCGeneratorTable
     End Enum
 #End Region
 

@@ -942,7 +942,7 @@ Public Class pnlInstallationsGeneral
                     ' past the default and usage checks.
                     If CType(table, ElectricMotorTable).RatedVoltage = 400 Then
                         lOK = False
-                        reason = ModelTable.CannotRemoveReason.Is400vMotors
+                        reason = ModelTable.CannotRemoveReason.CannotRemoveBecauseItIsTheLastDCGeneratorTable
                         Exit Sub
                     End If
                 End If
