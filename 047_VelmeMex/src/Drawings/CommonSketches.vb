@@ -934,7 +934,11 @@ Public Class CommonSketches
                 res.Add(pl)
                 res.Add(pl2)
                 Exit Select
-            Case KapakiaStyles.Faces
+            Case KapakiaStyles.Faces, KapakiaStyles.AlphaKapakia
+                If KapakiaStyle = KapakiaStyles.AlphaKapakia Then
+                    BaseColor = System.Drawing.Color.FromArgb(128, BaseColor)
+                    TopColor = System.Drawing.Color.FromArgb(128, TopColor)
+                End If
                 If pline1.Vertexes.Count = 4 Then
                     ' Polyline.To3DFace takes the colour before the elevation, but
                     ' Triangle.To3DFace takes the elevation first.
@@ -948,9 +952,10 @@ Public Class CommonSketches
                     Next
                 End If
                 Exit Select
-            Case KapakiaStyles.HatchedPolylines
-                Dim pl1 As VectorDraw.Professional.vdFigures.vdPolyline = pline1.ToVdPolyline(d, BaseColor, , , Drawing.Color.White)
-                Dim pl2 As VectorDraw.Professional.vdFigures.vdPolyline = pline1.ToVdPolyline(d, TopColor, , , Drawing.Color.White)
+            Case KapakiaStyles.HatchedPolylines, KapakiaStyles.ShadedLines_BlackFill
+                Dim fill As System.Drawing.Color = If(KapakiaStyle = KapakiaStyles.ShadedLines_BlackFill, Drawing.Color.Black, Drawing.Color.White)
+                Dim pl1 As VectorDraw.Professional.vdFigures.vdPolyline = pline1.ToVdPolyline(d, BaseColor, , , fill)
+                Dim pl2 As VectorDraw.Professional.vdFigures.vdPolyline = pline1.ToVdPolyline(d, TopColor, , , fill)
                 For Each p As gPoint In pl2.VertexList
                     p.z += Height
                 Next
@@ -1187,6 +1192,23 @@ Public Class CommonSketches
         DetailedFlat = Faces
         MultiColor = Faces
         upslope_and_downslope = Faces
+        ''' <summary>
+        ''' Caps drawn as faces in their colours made half transparent (alpha 128), so that what lies
+        ''' inside the body shows through them.
+        ''' </summary>
+        AlphaKapakia = 4
+        ''' <summary>Caps drawn as hatched polylines filled black instead of white.</summary>
+        ShadedLines_BlackFill = 5
+        ''' <summary>
+        ''' Names the electrical products use: no caps; caps (καπάκια) and the rendered and shaded
+        ''' modes' caps drawn as faces; the wire-frame mode's caps as bare outlines.
+        ''' </summary>
+        None = No
+        Kapakia = Faces
+        Kappakia = Faces
+        Rendered = Faces
+        Shaded = Faces
+        Wireframe = EmptyPolylines
     End Enum
 
     Public Shared Function GetTruncatedConeFigures(doc As vdDocument, diameter1 As Double, diameter2 As Double, height As Double, Color As System.Drawing.Color, resolution As Integer, m As Matrix) As List(Of vdFigure)

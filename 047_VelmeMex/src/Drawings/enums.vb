@@ -65,5 +65,12 @@ Public Enum ViewTypes3D
     Thumbnail = Render
     Thumbnail_wire = Wireframe
     Thumbnail_hidden = Hide
+    ''' <summary>
+    ''' Names the electrical products use: the ready-made sketch (wires) and shaded views, and the
+    ''' stylised view with hidden lines removed.
+    ''' </summary>
+    SketchiesEtoimes = Wireframe
+    ShadedEtoimes = Render
+    Stylized = Hide
 End Enum
 End Namespace

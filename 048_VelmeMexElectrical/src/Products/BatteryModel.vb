@@ -310,15 +310,16 @@ Namespace Products
             'Ανακατεύθυνση στην wize φορά!
             line.EnsureAntiClockwise()
 
-            ' Sketch mode gets no caps and every other mode, shaded included, gets filled caps.
-            Dim extrude_Style As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.No
+            ' Sketch mode gets no caps, the shaded mode gets AlphaKapakia and every other mode
+            ' gets Kapakia.
+            Dim extrude_Style As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.None
             Select Case RenderMode
-                Case ViewTypes3D.Wireframe
-                    extrude_Style = CommonSketches.KapakiaStyles.No
-                Case ViewTypes3D.Render
-                    extrude_Style = CommonSketches.KapakiaStyles.Faces
+                Case ViewTypes3D.SketchiesEtoimes
+                    extrude_Style = CommonSketches.KapakiaStyles.None
+                Case ViewTypes3D.ShadedEtoimes
+                    extrude_Style = CommonSketches.KapakiaStyles.AlphaKapakia
                 Case Else
-                    extrude_Style = CommonSketches.KapakiaStyles.Faces
+                    extrude_Style = CommonSketches.KapakiaStyles.Kapakia
             End Select
 
             ' The loop runs NumberOfModules + 1 times. The last pass, m = NumberOfModules, draws

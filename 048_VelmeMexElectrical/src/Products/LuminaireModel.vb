@@ -419,12 +419,12 @@ Namespace Products
             Dim KRenderMode As Drawings.CommonSketches.KapakiaStyles
             Select Case RenderMode
                 Case Drawings.ViewTypes3D.Wireframe
-                    KRenderMode = Drawings.CommonSketches.KapakiaStyles.EmptyPolylines
+                    KRenderMode = Drawings.CommonSketches.KapakiaStyles.Wireframe
                 Case Drawings.ViewTypes3D.Rendered
-                    KRenderMode = Drawings.CommonSketches.KapakiaStyles.Faces
+                    KRenderMode = Drawings.CommonSketches.KapakiaStyles.Rendered
                 ' Any render mode other than Wireframe or Rendered is drawn as Shaded.
                 Case Else '-> Shaded
-                    KRenderMode = Drawings.CommonSketches.KapakiaStyles.Faces
+                    KRenderMode = Drawings.CommonSketches.KapakiaStyles.Shaded
             End Select
             ' The housing is the outline extruded by the fitting's height in the caller's length
             ' unit.

@@ -345,12 +345,12 @@ Public Class PVInverterModel
 
         Select Case RenderMode
             Case Drawings.ViewTypes3D.Wireframe
-                vd = KapakiaStyles.EmptyPolylines
-            Case Drawings.ViewTypes3D.Hide
-                vd = KapakiaStyles.HatchedPolylines
+                vd = KapakiaStyles.Wireframe
+            Case Drawings.ViewTypes3D.Stylized
+                vd = KapakiaStyles.ShadedLines_BlackFill
             ' Any render mode other than Wireframe or Stylized is drawn shaded.
             Case Else
-                vd = KapakiaStyles.Faces
+                vd = KapakiaStyles.Shaded
 
         End Select
         figs.AddRange(Drawings.CommonSketches.GetExtruded3DPolyline(doc, p_, mLength, pColor, vd))

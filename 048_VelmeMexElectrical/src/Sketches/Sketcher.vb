@@ -128,7 +128,7 @@ Namespace Sketches
                     Dim ColorSide As Drawing.Color = Drawing.Color.Yellow : If Selected Then ColorSide = Drawing.Color.FromArgb(0, 255, 0)
                     ' No rotation is passed to the cylinder. Its side colour is yellow, or the
                     ' same pure green as other selected symbols.
-                    Dim c As List(Of VectorDraw.Professional.vdPrimaries.vdFigure) = CommonSketches.GetCylinderFigures(d, 0.3, 0.1, ColorSide, pInsPt, CylinderResolution, CommonSketches.KapakiaStyles.Faces)
+                    Dim c As List(Of VectorDraw.Professional.vdPrimaries.vdFigure) = CommonSketches.GetCylinderFigures(d, 0.3, 0.1, ColorSide, pInsPt, CylinderResolution, CommonSketches.KapakiaStyles.Kappakia)
                     Return New Architectural.Sketches.Sketch(s, c, False)
 
                 Case "hl076", "hl077", "hl072-1"
