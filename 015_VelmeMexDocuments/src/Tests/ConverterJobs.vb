@@ -130,5 +130,25 @@ Namespace Tests
         IO.File.Delete(file)
     End Sub
 
+    <TestMethod()> Public Sub CellTextTakesItsFontHeight()
+        ' A cell's FontHeight sizes its text as a multiple of the style's: 1.5 sets 9 pt text at 13.5 pt.
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        Dim tbl As New Table(10, 2)
+        tbl.AddCell("Plain", doc.PlainStyle)
+        tbl.AddCell("Larger", doc.PlainStyle, FontHeight:=1.5)
+        doc.Add(tbl)
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        Dim converter As New PDFConverter("")
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+        Using pdf = PdfDocument.Open(file)
+            Dim words = pdf.GetPage(1).GetWords().ToList()
+            Assert.AreEqual(doc.PlainStyle.FontSize, words.First(Function(w) w.Text = "Plain").Letters(0).PointSize, 0.01)
+            Assert.AreEqual(doc.PlainStyle.FontSize * 1.5, words.First(Function(w) w.Text = "Larger").Letters(0).PointSize, 0.01)
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
 End Class
 End Namespace
