@@ -120,6 +120,14 @@ Public MustInherit Class Tool
         ''' <summary>A 32-pixel image with its caption below: drawn Large.</summary>
         LargeWithText = Large
         Big32 = Large
+        ''' <summary>
+        ''' More names the electrical tools use: the ribbon's largest size is Large, so XLarge is Large;
+        ''' medium items, with or without their small image, are Normal.
+        ''' </summary>
+        XLarge = Large
+        MediumItem = Normal
+        MediumItemSmallImage = Normal
+        SmallMedium = Normal
     End Enum
 
     Protected _Size As ToolSize

@@ -223,6 +223,13 @@ Public Enum CursorType
     TrimExtendPipe = Pencil
     ''' <summary>The heat emitter tool's cursor while it places an emitter: the Add cursor.</summary>
     InsertHeatEmitter = Add
+    ''' <summary>Cursors the electrical tools ask for by name: drawing equipment, a cross, a polyline
+    ''' (Pencil), the small pointer (Arrow), moving a panel (MovingObject).</summary>
+    DrawEquipment = Pencil
+    CURSOR_CROSS = Pencil
+    DRAW_PLINE = Pencil
+    Micro = Arrow
+    MovePanel = MovingObject
 End Enum
 
 End Namespace
