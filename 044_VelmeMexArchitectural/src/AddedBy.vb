@@ -1,12 +1,12 @@
 Namespace Elements
 ''' <summary>
-''' Who added a surface of a room: the user, the surface discoverer from the building model, the
-''' discovery of openings, or the razor that cuts surfaces.
+''' Who added a surface of a room: the user, the surface discoverer from the building model (also
+''' named Discovery), or the razor that cuts surfaces.
 ''' </summary>
 Public Enum AddedBy
     User = 0
     SurfaceDiscoverer = 1
-    Discovery = 2
+    Discovery = SurfaceDiscoverer
     Razor = 3
 End Enum
 End Namespace

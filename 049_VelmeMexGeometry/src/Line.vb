@@ -25,6 +25,11 @@ Public Class Line
         ''' <summary>For a line drawn left to right: below it is its right side, above it its left.</summary>
         Bottom = Right
         Top = Left
+        ''' <summary>
+        ''' Either side may be the wrong one (the caller picks the end that falls where it wants):
+        ''' GetPerpendicularAt spans both sides, as for any side that is not Left or Right.
+        ''' </summary>
+        Wrongside = 3
     End Enum
 
     Public Enum IntersectionType

@@ -60,7 +60,7 @@ Public Class Beam
 
     Public Overrides ReadOnly Property Description(Language As String) As String
         Get
-            Dim strings = ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Language)
+            Dim strings = ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Language.ToLowerInvariant)
             Return $"{strings("ObjectName")} {Name}"
         End Get
     End Property

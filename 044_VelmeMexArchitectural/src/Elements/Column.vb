@@ -74,8 +74,8 @@ Namespace Elements
         <SuppressMessage("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>
         Default Public Overrides ReadOnly Property Description(Language As String) As String
             Get
-                ' The language names the file as given (file names are case-sensitive under Mono).
-                Dim Strings = ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Language)
+                ' The language code is lowercased before the lookup.
+                Dim Strings = ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Language.ToLowerInvariant)
                 Return String.Format("{0} {1}", Strings("ObjectName"), Me.Name)
             End Get
         End Property

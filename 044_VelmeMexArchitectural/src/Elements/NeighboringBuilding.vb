@@ -173,7 +173,7 @@ Public Class NeighboringBuilding
     <PropertyCategoryAttribute(PropertyCategory.General)>
     <LocalizedNamesAttribute("Opacity",
                              "Βαθμός αδιαφάνειας")>
-    Public Property Opacity As Integer
+    Public Property Opacity As Integer Implements IHasTransparency.Opacity
         Get
             Return Me._Opacity.Value
         End Get

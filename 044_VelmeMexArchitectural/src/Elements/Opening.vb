@@ -251,7 +251,7 @@ Public MustInherit Class Opening
 
     Default Public Overrides ReadOnly Property Description(Language As String) As String
         Get
-            Dim h = VelmeMex.Localization.ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Language)
+            Dim h = LoadLocalizedObjectInfo(ResourceFile, Language.ToLowerInvariant)
             Return Name + vbCrLf + h("Name_Width") + ":" + Width.ToString("N3") + ", " + h("Name_Height") + ":" + Height.ToString + ", z: " + Elevation.ToString("N3")
         End Get
     End Property

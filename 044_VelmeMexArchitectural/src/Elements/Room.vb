@@ -504,6 +504,12 @@ Namespace Elements
             End Get
         End Property
 
+        Public ReadOnly Property Opacity As Integer Implements IHasTransparency.Opacity
+            Get
+                Return CInt(OpacityPercent)
+            End Get
+        End Property
+
         Public Function GetCombinedOpacity(extraOpacity As Integer) As Integer
             ' Scales extraOpacity by this room's opacity. Example: opacity 10 with extraOpacity 50
             ' gives 10 / 100 * 50 / 100 * 100 = 5; CInt rounds halves to even.

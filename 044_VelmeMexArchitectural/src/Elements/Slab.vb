@@ -83,9 +83,9 @@ Public Class Slab
 
     Default Public Overrides ReadOnly Property Description(Language As String) As String
         Get
-            ' The file is named after the language as given (file names are case-sensitive under Mono), and the keys Name_Area and Name_Height must
+            ' Language is lower-cased before lookup, and the keys Name_Area and Name_Height must
             ' exist in that resource. Otherwise Item throws.
-            Dim lc As Dictionary(Of String, String) = ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Language)
+            Dim lc As Dictionary(Of String, String) = ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Language.ToLowerInvariant)
             Return Name & vbCrLf & lc.Item("Name_Area") & ": " & Area.ToString("N3") & ", " & lc.Item("Name_Height") & ": " & Thickness.ToString("N2")
         End Get
     End Property

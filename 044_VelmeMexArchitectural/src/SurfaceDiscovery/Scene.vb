@@ -59,7 +59,7 @@ Public Class Scene
         Return ret
     End Function
     Private Function GetBuilding3d() As String
-        pnl.SetViewType3D(VelmeMex.Drawings.ViewTypes3D.Render)
+        pnl.SetViewType3D(VelmeMex.Drawings.ViewTypes3D.SE_Iso)
         SetCameraPosition(pnl.Doc3d)
 
         Dim northAngle = New NorthAngle(New VelmeMex.Geometry.Point(10, 10), 1, bld.ActiveFloor)

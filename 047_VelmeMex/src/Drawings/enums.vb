@@ -37,6 +37,8 @@ Public Enum ViewTypes3D
     Perspective = 9
     ''' <summary>Parallel projection at equal angles to the three axes.</summary>
     Isometric = 10
+    ''' <summary>The isometric view from the south-east, the one Isometric names.</summary>
+    SE_Iso = Isometric
     ''' <summary>Solid faces, coloured.</summary>
     Solid = 11
     ''' <summary>Shaded surfaces with shadows cast on them.</summary>

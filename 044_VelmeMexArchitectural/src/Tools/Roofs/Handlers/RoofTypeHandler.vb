@@ -145,7 +145,7 @@ Namespace Tools.Roofs.Handlers
             ' The segment whose midpoint is nearest the click is the low eave. An empty perimeter
             ' makes First throw.
             Dim lowestSegment As Line = finishedPerimeter.LineSegments.OrderBy(Function(seg) seg.MidPoint.Distance2D(pt)).First
-            Dim perpendicularSegment = lowestSegment.GetPerpendicularAt(lowestSegment.MidPoint, 2, Line.Side.Both)
+            Dim perpendicularSegment = lowestSegment.GetPerpendicularAt(lowestSegment.MidPoint, 2, Line.Side.Wrongside)
             Dim innerPerpendicular As New Line(lowestSegment.MidPoint, perpendicularSegment.FromPoint)
             ' The perpendicular end that falls inside the perimeter is used, so the arrow always
             ' points inward.
