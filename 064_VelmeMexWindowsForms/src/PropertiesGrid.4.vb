@@ -63,6 +63,17 @@ Partial Public Class PropertiesGrid
 	    ExtendedList = ObjectList
 	    Expandable = SubObject
 	    MultiPartEdit = SubObject
+	    ''' <summary>Other names the architectural tools use for a point edited through its X and Y.</summary>
+	    ArrayEditor = SubObject
+	    Point = SubObject
+	    Point2D = SubObject
+	    PointDouble = SubObject
+	    Point_Editor = SubObject
+	    CustomPoint = SubObject
+	    ExpandablePointEditor = SubObject
+	    SubProperty = SubObject
+	    ''' <summary>A hatch pattern picked from the list of pattern names the caller gives.</summary>
+	    FillPattern = Combobox
 	    ButtonEdit = EditorButton
 	    ButtonEditor = EditorButton
 	    ''' <summary>A radiator's type, picked from the list of its enumeration's values.</summary>

@@ -172,14 +172,17 @@ namespace VectorDraw.Professional.Internal
 
         /// <summary>
         /// The pieces of (a op b) as closed counter-clockwise rings (first point repeated). The
-        /// result is cut by horizontal lines through the vertexes of b that lie strictly within
-        /// a's height; the pieces are listed from the lowest band up and, in a band, from left to
-        /// right. Each ring starts at its lowest, leftmost vertex.
+        /// result of a subtraction is cut by horizontal lines through the vertexes of b that lie
+        /// strictly within a's height; an intersection, which is the same whichever outline comes
+        /// first, is not cut (each connected part is one ring). The pieces are listed from the
+        /// lowest band up and, in a band, from left to right. Each ring starts at its lowest,
+        /// leftmost vertex.
         /// </summary>
         internal static List<List<gPoint>> Pieces(List<gPoint> a, List<gPoint> b, int mode, double z)
         {
             double minA = a.Min(p => p.y), maxA = a.Max(p => p.y);
-            var cuts = b.Select(p => p.y).Where(y => y > minA + Eps && y < maxA - Eps).Distinct().OrderBy(y => y).ToList();
+            var cuts = mode == 1 ? new List<double>()
+                : b.Select(p => p.y).Where(y => y > minA + Eps && y < maxA - Eps).Distinct().OrderBy(y => y).ToList();
             var bounds = new List<double> { double.MinValue };
             bounds.AddRange(cuts);
             bounds.Add(double.MaxValue);

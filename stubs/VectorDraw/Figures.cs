@@ -175,8 +175,8 @@ namespace VectorDraw.Professional.vdFigures
 
         /// <summary>
         /// Region operation between this closed outline and <paramref name="other"/>, worked in this
-        /// polyline's plane. Subtraction and intersection give the result's pieces, cut by
-        /// horizontal lines (in that plane) through the other outline's vertexes (see
+        /// polyline's plane. Subtraction gives the result's pieces, cut by horizontal lines (in
+        /// that plane) through the other outline's vertexes, intersection its connected parts (see
         /// Boolean2D.Pieces), each closed with its first point repeated; union gives its
         /// outlines. Outlines that are not in one plane give no curves.
         /// </summary>

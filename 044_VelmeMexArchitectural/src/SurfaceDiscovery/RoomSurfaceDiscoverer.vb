@@ -1022,7 +1022,7 @@ Namespace SurfaceDiscovery
         Private Iterator Function FromRoofFace(face As RoofFace, room As Room, horizontal As Boolean, bottomZ As Double?) As IEnumerable(Of Surface)
             Dim poly = New Polyline(True, face.Points.ToArray).WithZ(0)
             Dim roomPoly = room.Polyline.Copy.WithZ(0)
-            Dim intersections = poly.GetIntersections(roomPoly, False, 0.01)
+            Dim intersections = roomPoly.GetIntersections(poly, False, 0.01)
 
             For Each intersection In intersections
                 ' The first Nothing intersection ends the sequence, so any intersections after it

@@ -204,7 +204,7 @@ Namespace Tools
 
             If Selection.Count = 1 Then
                 Dim pd As PropertiesGrid.PropData = proGrid.Properties("Center")
-                pd.EditorType = PropertiesGrid.EditorTypes.SubObject
+                pd.EditorType = PropertiesGrid.EditorTypes.Point_Editor
                 pd.Category = "Cat_General"
                 pd.AddSubProperties({"X", "Y"}, True, False)
                 pd = Nothing

@@ -155,7 +155,7 @@ Namespace Tools
       Dim pd As WindowsForms.PropertiesGrid.PropData
       If Selection.Count = 1 Then
         pd = proGrid.Properties("Center")
-        pd.EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
+        pd.EditorType = WindowsForms.PropertiesGrid.EditorTypes.PointDouble
         pd.Category = "Cat_Geometry"
         pd.AddSubProperties(New String() {"X", "Y"}, True)
         pd = Nothing

@@ -750,14 +750,14 @@ Class DimensionTool
 
         If Selection.Count = 1 Then
             With proGrid.Properties("FromPoint")
-                .EditorType = EditorTypes.SubObject
+                .EditorType = EditorTypes.ExpandablePointEditor
                 .Name = _Strings("StartPoint")
                 .Category = "Cat_MeasureLine"
                 .AddSubProperties(New String() {"X", "Y"})
             End With
 
             With proGrid.Properties("ToPoint")
-                .EditorType = EditorTypes.SubObject
+                .EditorType = EditorTypes.ExpandablePointEditor
                 .Name = _Strings("EndPoint")
                 .Category = "Cat_MeasureLine"
                 .AddSubProperties(New String() {"X", "Y"})

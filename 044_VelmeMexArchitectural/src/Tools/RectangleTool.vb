@@ -178,7 +178,7 @@ Public Class RectangleTool : Implements ITool
         If sel.Count = 1 Then
 
             Prop = proGrid.Properties("BottomLeft")
-            Prop.EditorType = EditorTypes.SubObject
+            Prop.EditorType = EditorTypes.CustomPoint
             Prop.Category = "Cat_Geometry"
             Prop.AddSubProperties({"X", "Y"}, True, False)
             Prop = Nothing

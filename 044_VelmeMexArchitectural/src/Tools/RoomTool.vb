@@ -237,7 +237,7 @@ Namespace Tools
             If (sel.Count = 1) Then
                 proGrid.Properties.Add(New PropData("TextPoint", False, "", "", "", "Cat_Text", True, EditorTypes.ComboBox))
                 With proGrid.Properties("TextPoint")
-                    .EditorType = EditorTypes.SubObject
+                    .EditorType = EditorTypes.SubProperty
                     .Category = "Cat_Text"
                     .AddSubProperties({"X", "Y"}, True)
                 End With

@@ -239,7 +239,7 @@ Namespace Tools
 		    ' selected.
 		    If Selection.Count = 1 Then
 		        With proGrid.Properties(NameOf(SolarPath.CenterPoint))
-		            .EditorType = EditorTypes.SubObject
+		            .EditorType = EditorTypes.Point
 		            .Category = "Cat_Geometry"
 		            .AddSubProperties(New String() {NameOf(Point.X), NameOf(Point.Y)}, True, False)
 		        End With

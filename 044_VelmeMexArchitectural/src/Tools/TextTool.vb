@@ -231,7 +231,7 @@ Namespace Tools
             If Selection.Count = 1 Then
                 proGrid.AddProperties({"Point"}, True, False)
                 With proGrid.Properties("Point")
-                    .EditorType = WindowsForms.PropertiesGrid.EditorTypes.SubObject
+                    .EditorType = WindowsForms.PropertiesGrid.EditorTypes.ArrayEditor
                     .Category = "Cat_General"
                     .AddSubProperties({"X", "Y"}, True, False)
                 End With

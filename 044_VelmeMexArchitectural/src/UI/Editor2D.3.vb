@@ -132,7 +132,7 @@ Namespace UI
                     If Not f.FloorPlan Is Nothing AndAlso f.FloorPlan.Visible2D Then
 						_XPGrid.AddProperties(New String() {"FloorPlan.InsertionPoint"}, False, True)
 						With _XPGrid.Properties("FloorPlan.InsertionPoint")
-							.EditorType = EditorTypes.SubObject
+							.EditorType = EditorTypes.Point2D
 							.Category = "Cat_General"
 							.AddSubProperties(New String() {"X", "Y"}, False, False)
                         End With
@@ -156,7 +156,7 @@ Namespace UI
                     Case TypeOf o(0) Is NorthAngle
                         _XPGrid.Initialize(New String() {"Center", "Angle", "Size"}, True, False)
                         With _XPGrid.Properties("Center")
-                            .EditorType = EditorTypes.SubObject
+                            .EditorType = EditorTypes.Point2D
                             .AddSubProperties(New String() {"X", "Y"}, True, False)
                             .Name = _Strings.LocalizedString("InsertionPoint")
                             .Category = "Cat_General"

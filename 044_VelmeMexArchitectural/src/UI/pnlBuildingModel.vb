@@ -696,8 +696,8 @@ Public Class pnlBuildingModel
         Dim r = _PrintPreviewForm.Showdialog()
 
         Dim Actions = New Dictionary(Of frmPrintPreview.Result, System.Action) From {
-            {frmPrintPreview.Result.SaveSettingsDontPrint, AddressOf SaveSettingsDontPrint},
-            {frmPrintPreview.Result.OKPrint, Sub() OkSendToFileOrPrinter(command)}
+            {frmPrintPreview.Result.PrintSettingsSavedNoPrint, AddressOf SaveSettingsDontPrint},
+            {frmPrintPreview.Result.PrintOrOk, Sub() OkSendToFileOrPrinter(command)}
         }
         If Actions.ContainsKey(r) Then Actions(r)()
 

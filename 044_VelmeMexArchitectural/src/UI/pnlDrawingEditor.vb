@@ -756,7 +756,7 @@ Public Class pnlDrawingEditor
             End If
             ' PrintSettings is updated and DocumentChanged raised only when the preview closes
             ' with OK. Cancelling leaves the stored settings as they were.
-            If f.Showdialog() = VelmeMex.Applications.WindowsForms.Printing.frmPrintPreview.Result.OKPrint Then
+            If f.Showdialog() = VelmeMex.Applications.WindowsForms.Printing.frmPrintPreview.Result.OK Then
 
                 f.GripsVisible(False)
                 Reflection.CopyUtil.Copy(f.PrintSettings, PrintSettings)

@@ -103,7 +103,7 @@ Public Class frmBrowseSimpleConTypes
     Private Sub InitiateCTypePropGrid()
         Me._xCTypePropGrid.Categorized = True
         _xCTypePropGrid.Initialize(New String() {"Code", "Name", "Thickness", "FillColor", "FillBkColor", "HatchPattern", "HatchScale"}, True, True)
-        _xCTypePropGrid.Properties("HatchPattern").EditorType = PropertiesGrid.EditorTypes.Combobox
+        _xCTypePropGrid.Properties("HatchPattern").EditorType = PropertiesGrid.EditorTypes.FillPattern
         _xCTypePropGrid.Properties("HatchPattern").ComboBoxItems = Libraries.Hatches.SharedLib.HatchNames.Select(Function(n) New XComboItem(n, n)).ToList
     End Sub
 

@@ -104,6 +104,10 @@ Public Class frmPrintPreview
         OKPrint = 1
         Cancel = 2
         SaveSettingsDontPrint = 3
+        ''' <summary>Other names callers give the OK (print) and the save-settings outcomes.</summary>
+        OK = OKPrint
+        PrintOrOk = OKPrint
+        PrintSettingsSavedNoPrint = SaveSettingsDontPrint
     End Enum
 
     Public ReadOnly Property FullDocument As VectorDraw.Professional.vdObjects.vdDocument
