@@ -53,7 +53,7 @@ Public Module SceneTesting
         Return ret
     End Function
     Private Function GetBuilding3d(scene As Scene) As String
-        pnl.SetViewType3D(VelmeMex.Drawings.ViewTypes3D.Render)
+        pnl.SetViewType3D(VelmeMex.Drawings.ViewTypes3D.SE_Iso)
         SetCameraPosition(pnl.Doc3d)
 
         Dim northAngle = New NorthAngle(New VelmeMex.Geometry.Point(10, 10), 1, bld.ActiveFloor)

@@ -106,6 +106,10 @@ Public Class frmPrintPreview
         SaveSettingsDontPrint = 3
         ''' <summary>Print every sheet at once; a panel with no such job does nothing for it.</summary>
         PrintAll = 4
+        ''' <summary>Other names callers give the OK (print) and the save-settings outcomes.</summary>
+        OK = OKPrint
+        PrintOrOk = OKPrint
+        PrintSettingsSavedNoPrint = SaveSettingsDontPrint
     End Enum
 
     Public ReadOnly Property FullDocument As VectorDraw.Professional.vdObjects.vdDocument
