@@ -123,7 +123,7 @@ namespace VectorDraw.Professional.vdObjects
             get
             {
                 var c = Document?.ActionControl;
-                int h = c != null && c.Height > 0 ? c.Height : 400;
+                int h = c != null && c.Visible && c.Height > 0 ? c.Height : 400;
                 return ViewSize / h;
             }
         }
