@@ -91,6 +91,20 @@ Public Class FlowRates
     End Sub
 
     ''' <summary>
+    ''' The Riser diagram of HeatingDesign draws the heating network: the manifold and the
+    ''' radiator it feeds get their sketches.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub RiserDiagramDrawsManifoldAndRadiator()
+        Dim r1 = RadiatorOnManifold()
+        prjh.HydronicTree.Construct(False)
+        Dim riser = prjh.GetRiser(New Drawings.Document(New VectorDraw.Professional.Components.vdDocumentComponent().Document))
+        riser.DrawRiserDiagram()
+        Assert.IsTrue(riser._ElementSketches.ContainsKey(r1))
+        Assert.IsTrue(riser._ElementSketches.Keys.OfType(Of Manifold).Any)
+    End Sub
+
+    ''' <summary>
     ''' A manifold and a radiator in a room of 1500 W (entered by hand, as the room panel allows),
     ''' joined by a double pipe drawn from the manifold's free ports to the radiator.
     ''' </summary>

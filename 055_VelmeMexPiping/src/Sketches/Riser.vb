@@ -160,10 +160,10 @@ Public MustInherit Class Riser
         Debug.Print("===============================================")
         Debug.Print("Piping.Sketches.Riser.DrawRiserDiagram()  started")
 
-        ' When the application id is 22, only DHW roots are drawn; otherwise only pressured hot
-        ' water roots are drawn.
+        ' HeatingDesign (application id 22) draws only the heating roots; other programs draw only
+        ' the DHW roots.
         Dim FluidState As PipeRunningFluid = If(
-            Applications.Application.Current.Id = 22,
+            Applications.Application.Current.Id <> 22,
             PipeRunningFluid.DHW,
             PipeRunningFluid.PressuredHotWater)
         ' Only roots carrying this application's fluid are drawn. Roots with no subnodes are held

@@ -43,7 +43,7 @@ Public Class frmProjectPipesTagSettings
         UpdateControls()
     End Sub
     Private Sub InitializeGrids()
-        Dim pipeRoutes = CType((From x In _Project.PipeRoutes Select x), Global.System.Collections.Generic.IEnumerable(Of Elements.PipeRoute))
+        Dim pipeRoutes = CType((From x In _Project.PipeRoutes Select x).ToList, Global.System.Collections.Generic.IEnumerable(Of Elements.PipeRoute))
         _xGridPipes = New XGrid(Me.GridPipes, GridMode.Standard, Applications.Application.Current.Language, _Controls.Translations, Me.Name, GridPipesVisibleColumns)
         _xGridPipes.SetInitiateGridMethod(AddressOf InitiateGrids)
         _xGridPipes.CurrentUnits = _Project.Units.GetUnitDescriptions()
