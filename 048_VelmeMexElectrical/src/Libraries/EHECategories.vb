@@ -47,7 +47,7 @@ Public Class EHECategory
         Get
             Dim exeAssembly As Assembly = Assembly.GetExecutingAssembly()
             Dim pathDir As String = Path.GetDirectoryName(exeAssembly.Location)
-            Return Path.Combine(pathDir, "Libraries", "EHECategories.lib")
+            Return Path.Combine(pathDir, "libraries", "EHECategories.lib")
         End Get
     End Property
 
