@@ -4,7 +4,8 @@
 //   LAYER   name  argb  lineweight
 //   BLOCK   name  ox oy oz      (figures follow until ENDBLOCK)
 //   FIG     type  layer  argb|FG  lineweight  data...
-// with type LINE, PLINE, CIRCLE, ARC, TEXT, POINT, 3DFACE, POLYFACE, RECT, INSERT.
+// with type LINE, PLINE, CIRCLE, ARC, TEXT, ATTDEF (a TEXT record followed by the tag), POINT, 3DFACE,
+// POLYFACE, RECT, INSERT.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -74,7 +75,8 @@ namespace VectorDraw.Professional.Internal
                     type = "PLINE";
                     data = ((int)p.Flag).ToString(Inv) + "\t" + string.Join(";", p.VertexList.Select(v => P(v) + " " + N(v.Bulge)));
                     break;
-                case vdText t: type = "TEXT"; data = P(t.InsertionPoint) + "\t" + N(t.Height) + "\t" + N(t.Rotation) + "\t" + ((int)t.HorJustify).ToString(Inv) + "\t" + ((int)t.VerJustify).ToString(Inv) + "\t" + Esc(t.TextString); break;
+                case vdAttribDef ad: type = "ATTDEF"; data = TextData(ad) + "\t" + Esc(ad.TagString); break;
+                case vdText t: type = "TEXT"; data = TextData(t); break;
                 case vdPoint pt: type = "POINT"; data = P(pt.InsPoint); break;
                 case vd3DFace face: type = "3DFACE"; data = string.Join(";", face.VertexList.Select(P)); break;
                 case vdPolyface pf: type = "POLYFACE"; data = string.Join(";", pf.VertexList.Select(P)) + "\t" + string.Join(" ", pf.FaceList.Select(i => i.ToString(Inv))); break;
@@ -84,6 +86,16 @@ namespace VectorDraw.Professional.Internal
             }
             string color = f.PenColor.IsForGround ? "FG" : f.PenColor.SystemColor.ToArgb().ToString(Inv);
             sb.AppendLine(string.Join("\t", "FIG", type, Esc(f.Layer?.Name ?? ""), color, ((int)f.LineWeight).ToString(Inv), data));
+        }
+
+        private static string TextData(vdText t)
+        {
+            return P(t.InsertionPoint) + "\t" + N(t.Height) + "\t" + N(t.Rotation) + "\t" + ((int)t.HorJustify).ToString(Inv) + "\t" + ((int)t.VerJustify).ToString(Inv) + "\t" + Esc(t.TextString);
+        }
+        private static void ReadText(vdText t, string[] f, int k)
+        {
+            t.TextString = Unesc(f[k + 5]); t.InsertionPoint = ReadP(f[k]); t.Height = D(f[k + 1]); t.Rotation = D(f[k + 2]);
+            t.HorJustify = (VdConstHorJust)int.Parse(f[k + 3], Inv); t.VerJustify = (VdConstVerJust)int.Parse(f[k + 4], Inv);
         }
 
         private static double D(string s) { return double.Parse(s, NumberStyles.Float, Inv); }
@@ -144,10 +156,8 @@ namespace VectorDraw.Professional.Internal
                     break;
                 case "CIRCLE": fig = new vdCircle(doc, ReadP(f[k]), D(f[k + 1])); break;
                 case "ARC": fig = new vdArc(doc, ReadP(f[k]), D(f[k + 1]), D(f[k + 2]), D(f[k + 3])); break;
-                case "TEXT":
-                    fig = new vdText(doc, Unesc(f[k + 5]), ReadP(f[k]), D(f[k + 1]))
-                    { Rotation = D(f[k + 2]), HorJustify = (VdConstHorJust)int.Parse(f[k + 3], Inv), VerJustify = (VdConstVerJust)int.Parse(f[k + 4], Inv) };
-                    break;
+                case "TEXT": fig = new vdText(doc); ReadText((vdText)fig, f, k); break;
+                case "ATTDEF": var ad = new vdAttribDef(doc) { TagString = Unesc(f[k + 6]) }; ReadText(ad, f, k); fig = ad; break;
                 case "POINT": fig = new vdPoint(doc, ReadP(f[k])); break;
                 case "3DFACE": fig = new vd3DFace(doc, new gPoints(f[k].Split(';').Select(ReadP))); break;
                 case "POLYFACE":

@@ -159,7 +159,7 @@ Public Class Prepare
             Case FormFile.FormTypes.SetupDeployed
                 Dim ExecutingFolder As String = VelmeMex.Applications.Application.Current.ExecutingFolder
                 Dim FolderOfForms = System.IO.Path.Combine(ExecutingFolder, "drawingforms")
-                FormInsert = vdUtil.Blocks.AddBlockFromFileAndInsert(Document, FolderOfForms, New gPoint(0, 0), System.Math.PI * 0, 1, Nothing, "", FormAttributes)
+                FormInsert = vdUtil.Blocks.AddBlockFromFileAndInsert(Document, System.IO.Path.Combine(FolderOfForms, PrintSettings.Form.FilePath), New gPoint(0, 0), System.Math.PI * 0, 1, Nothing, "", FormAttributes)
             Case FormFile.FormTypes.AbsolutePath
                 FormInsert = vdUtil.Blocks.AddBlockFromFileAndInsert(Document, PrintSettings.Form.FilePath, New gPoint(0, 0), System.Math.PI * 0, 1, Nothing, "", FormAttributes)
             Case FormFile.FormTypes.Embedded
