@@ -75,7 +75,7 @@ namespace Infragistics.Win.UltraWinTabControl
         internal UltraTabsCollection(UltraTabControlBase owner) { _owner = owner; }
         public int Count { get { return _tabs.Count; } }
         public UltraTab this[int index] { get { return _tabs[index]; } }
-        public UltraTab this[string key] { get { return _tabs.FirstOrDefault(t => t.Key == key); } }
+        public UltraTab this[string key] { get { return _tabs.FirstOrDefault(t => string.Equals(t.Key, key, StringComparison.OrdinalIgnoreCase)); } }
         public UltraTab Add() { return Add(new UltraTab()); }
         public UltraTab Add(string key) { return Add(new UltraTab(key, key)); }
         public UltraTab Add(string key, string text) { return Add(new UltraTab(key, text)); }
