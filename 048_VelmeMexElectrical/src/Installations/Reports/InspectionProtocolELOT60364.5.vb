@@ -27,7 +27,7 @@ Namespace Installations.Reports
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 ' Spanning 2 leaves 7 cells in this row, so the three headers land on columns 3, 6
                 ' and 9, above the checkboxes.
-                .AddCell($"<b> 2. Δοκιμές :</b>", Arial8, rowspan:=2)
+                .AddCell($"<b> 2. Δοκιμές :</b>", Arial8, colspan:=2)
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
 
                 .Cell_ActiveStyle = Arial6
@@ -66,7 +66,7 @@ Namespace Installations.Reports
                 .Cell_ActiveStyle = Arial8
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
                 ' A span of 9 makes the remarks one full-width last row.
-                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial8, rowspan:=9, textAlpha:=0.8F)
+                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial8, colspan:=9, textAlpha:=0.8F)
 
                 .KeepTogether = True
 
@@ -100,7 +100,7 @@ Namespace Installations.Reports
                 'First row.
                 .Cell_ActiveStyle = Arial7
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .AddCell($"<b> 2. Δοκιμές :</b>", Arial10, rowspan:=2)
+                .AddCell($"<b> 2. Δοκιμές :</b>", Arial10, colspan:=2)
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Right
 
                 .Cell_ActiveStyle = Arial6
@@ -137,7 +137,7 @@ Namespace Installations.Reports
                 'Last row.
                 .Cell_ActiveStyle = Arial10
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Center
-                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial9, rowspan:=9, textAlpha:=0.8F)
+                .AddCell($"Παρατηρήσεις : <i>{_IP.TestingCheckRemarks}</i>", Arial9, colspan:=9, textAlpha:=0.8F)
 
                 .KeepTogether = True
 
