@@ -173,6 +173,14 @@ Namespace Tests
             Assert.AreSame(incomer.tabIncomer.Tab, incomer.UltraTabControlBottom.SelectedTab)
         End Sub
 
+        <TestMethod()> Public Sub ReportsViewOpens()
+            ' The Reports tab's panel fills the installation documents, the inspection protocol's
+            ' tests table among them (one heading spanning two columns, a 9-wide remarks row).
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim reports As New Installations.UI.pnlProjectOutputYDE(project)
+            Assert.IsNotNull(reports)
+        End Sub
+
         <TestMethod()> Public Sub BoardMaterialIsActiveForTheMaterialTools()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
