@@ -336,6 +336,14 @@ Public Class ResourceFiles
 
         Dim resxPath = IO.Path.Combine(IO.Path.Combine(ExecutingFolder, "langres"), XMLFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
+        ' Callers name one file with the language in either case (Opening_English from the
+        ' property grid, Opening_english from Description): a file whose name differs only in
+        ' case is the same file.
+        Dim resxFolder = IO.Path.GetDirectoryName(resxPath)
+        If Not File.Exists(resxPath) AndAlso Directory.Exists(resxFolder) Then
+            resxPath = If(Directory.EnumerateFiles(resxFolder).FirstOrDefault(Function(f) String.Equals(IO.Path.GetFileName(f), IO.Path.GetFileName(resxPath), StringComparison.OrdinalIgnoreCase)), resxPath)
+        End If
+
         If Not File.Exists(resxPath) Then
             Return New Dictionary(Of String, String)
         End If
