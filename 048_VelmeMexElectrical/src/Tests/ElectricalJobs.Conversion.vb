@@ -1,0 +1,40 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Electrical.Elements
+
+Namespace Tests
+
+    Partial Public Class ElectricalJobs
+
+        ''' <summary>
+        ''' An old-version project database converts as the Convert projects command runs it: the
+        ''' converter over the .mdb, the wizard's worker for its progress, one project exported into a
+        ''' folder. OldProject.mdb holds project 1 with the main board MDB (lighting, sockets and a
+        ''' feeder to DB1) and the sub-board DB1 (lighting, sockets).
+        ''' </summary>
+        <TestMethod()> Public Sub OldProjectDatabaseConvertsWithItsBoardsAndCircuits()
+            Dim converter As New ProjectConverter(VelmeMex.TSystem.UnitTestsUtil.TestDataFile("OldProject.mdb"), VelmeMex.Applications.Application.Current.FileExtension)
+            Dim worker As New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}
+            AddHandler worker.ProgressChanged, Sub(s, e) CType(e.UserState, Projects.ProjectConverterBase.ProgressData).Processed = True
+            converter.Worker = worker
+            Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "Conversion_" & Guid.NewGuid.ToString("N"))
+            IO.Directory.CreateDirectory(folder)
+            Try
+                Dim project = CType(converter.ExportProject(folder, 1), ElectricalProject)
+                Assert.IsTrue(IO.File.Exists(project.FileName))
+                Assert.AreEqual("E-2011-07", project.Code)
+                Dim main = CType(project.PPCNode.SubNodes.Single, Pinakas)
+                Assert.AreEqual("MDB", main.ShortName)
+                Assert.AreEqual(3, main.AllCircuits.Count)
+                Dim sub1 = CType(main.SubNodes.Single, Pinakas)
+                Assert.AreEqual("DB1", sub1.ShortName)
+                Assert.AreEqual(2, sub1.AllCircuits.Count)
+                Dim feeder = main.AllCircuits.Single(Function(c) c.Load.LoadType = LoadTypes.SubPanel)
+                Assert.AreSame(sub1, feeder.Load.SubNode)
+                Assert.AreEqual(22.0, main.AllCircuits.Single(Function(c) c.Load.Name = "Sockets").Cable.Length, 0.001)
+            Finally
+                IO.Directory.Delete(folder, True)
+            End Try
+        End Sub
+
+    End Class
+End Namespace
