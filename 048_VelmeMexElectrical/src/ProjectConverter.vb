@@ -203,6 +203,8 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
             NewProject.Building.Elements.Add(drawing)
 
             NewProject.Building.Floors.Add(floor)
+            ' The boards find their floor in this map by their LevelID.
+            _imLevels(CInt(Row("LevelID"))) = floor
         Next
 
         CType(NewProject.Building.Floors, TSystem.ComponentModel.ExtendedList(Of Architectural.Elements.Floor)).Sort("Elevation", System.ComponentModel.ListSortDirection.Descending)

@@ -9,7 +9,7 @@ Namespace Tests
         ''' An old-version project database converts as the Convert projects command runs it: the
         ''' converter over the .mdb, the wizard's worker for its progress, one project exported into a
         ''' folder. OldProject.mdb holds project 1 with the main board MDB (lighting, sockets and a
-        ''' feeder to DB1) and the sub-board DB1 (lighting, sockets).
+        ''' feeder to DB1) on the ground floor and the sub-board DB1 (lighting, sockets) on the first.
         ''' </summary>
         <TestMethod()> Public Sub OldProjectDatabaseConvertsWithItsBoardsAndCircuits()
             Dim converter As New ProjectConverter(VelmeMex.TSystem.UnitTestsUtil.TestDataFile("OldProject.mdb"), VelmeMex.Applications.Application.Current.FileExtension)
@@ -27,6 +27,7 @@ Namespace Tests
                 Assert.AreEqual(3, main.AllCircuits.Count)
                 Dim sub1 = CType(main.SubNodes.Single, Pinakas)
                 Assert.AreEqual("DB1", sub1.ShortName)
+                Assert.AreEqual("First floor", sub1.Floor.Name)
                 Assert.AreEqual(2, sub1.AllCircuits.Count)
                 Dim feeder = main.AllCircuits.Single(Function(c) c.Load.LoadType = LoadTypes.SubPanel)
                 Assert.AreSame(sub1, feeder.Load.SubNode)
