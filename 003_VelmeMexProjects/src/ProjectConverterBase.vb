@@ -160,7 +160,9 @@ Public MustInherit Class ProjectConverterBase
       Dim p As New ProgressData("", "", -1, Text, MaxProgress, CurrentProgress)
       _worker.ReportProgress(-1, p)
       While p.Processed = False
-        Application.DoEvents()
+        ' On the worker's own thread this only waits for the form's handler: Mono's DoEvents
+        ' there reads the form's X events and hangs both threads.
+        If Threading.Thread.CurrentThread.IsBackground Then Threading.Thread.Sleep(1) Else Application.DoEvents()
       End While
 
     Else
