@@ -214,7 +214,7 @@ Public Class ElectricalDesignApplication
         Dim Project As New Electrical.ElectricalProject(filename, retOpenResult)
 
         ' Trial editions open projects under any standard. Licensed copies without the
-        ' international standards module cannot open EN50000 or EN50000YB projects, and the
+        ' international standards module cannot open IEC60364 or BS7671 projects, and the
         ' result is reported as UserCanceled.
         If Not Electrical.LicensingUtils.InTrialEdition Then
             Select Case Project.ElectricalSettings.Standard

@@ -51,7 +51,7 @@ Public Class frmProjectMain
         ' line throws.
         Dim project = CType(_Project, Electrical.ElectricalProject)
         Dim s = project.ElectricalSettings.Standard.ToString()
-        ' EL60364 gets a Greek label. Every other standard shows its enum name, e.g. "EN50000".
+        ' ELOT60364 gets a Greek label. Every other standard shows its enum name, e.g. "IEC60364".
         If project.ElectricalSettings.Standard = Electrical.ElectricalStandard.ELOT60364 Then s = "ΕΛΟΤ 60364"
         ribbonTabs.Add(New RibbonTab("TabElectricalDistribution", $"{strings.LocalizedString("TabElectricalDistribution")}, {s}", GetType(Electrical.UI.pnlDistribution).Name))
         ribbonTabs.Add(New RibbonTab("TabGeneral", strings.LocalizedString("TabGeneralData"), GetType(Electrical.UI.pnlElectricalGeneral).Name))

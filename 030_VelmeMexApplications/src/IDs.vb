@@ -32,3 +32,12 @@ End Enum
 Public Enum UserModuleId
     YDE = 60
 End Enum
+
+''' <summary>
+''' Ids of the electrical programs (Application.Current.Id). ELEC_HVELEC is ElectricalDesign (21,
+''' the 041 AppType of the same number): the electrical program with medium-voltage supplies,
+''' transformers and short-circuit currents.
+''' </summary>
+Public Enum ApplicationID
+    ELEC_HVELEC = 21
+End Enum

@@ -332,7 +332,7 @@ Public Class BlockDiagramWithRecursion
         modelparams.TextHeight2 = TextH3
         modelparams.HorizontalClearance = Dx
         modelparams.VerticalClearance = Dy
-        modelparams.ConnectorLinesType = ConnectorLinesType.Straight
+        modelparams.ConnectorLinesType = ConnectorLinesType.ToCentreUp
         modelparams.TextGetter = Function(n As DistributionNode) n.ShortName
         modelparams.FloorNameGetter = Function(n As DistributionNode) n.FloorName
 
@@ -514,7 +514,7 @@ Public Class BlockDiagramWithRecursion
     Private Function GetPinakasVoltageAndMore(pinakas As Pinakas) As String
         Dim s As String = pinakas.WorkingVoltage
 
-        If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign And _BDS.ShowIkmax Then
+        If Application.Current.Id = ApplicationID.ELEC_HVELEC And _BDS.ShowIkmax Then
             s &= $" Ik={pinakas.Ik:N1}kA"
         End If
 
