@@ -50,6 +50,8 @@ Public Class Descriptions
         Rooms = 7
         Appliances = 8
         YDENotes = 9
+        ''' <summary>Descriptions of the solar parts of an installation (PV arrays, strings, inverters, batteries).</summary>
+        Solar = 10
     End Enum
     ''' <summary>
     ''' A new list is built on each call. YDENotes is included only when the running module is YDE.
@@ -65,6 +67,7 @@ Public Class Descriptions
             l.Add(CategorySelectors.ConstructionTypes)
             l.Add(CategorySelectors.Rooms)
             l.Add(CategorySelectors.Appliances)
+            l.Add(CategorySelectors.Solar)
             If Application.Current.Id = UserModuleId.YDE Then
                 l.Add(CategorySelectors.YDENotes)
             End If

@@ -503,6 +503,14 @@ Namespace Elements
                 Return Name & ", El. = " & Elevation.ToString("N2") & " m"
             End Get
         End Property
+        ''' <summary>
+        ''' The floor's name alone, without the elevation that NameAndElevation adds.
+        ''' </summary>
+        ReadOnly Property ShortName As String
+            Get
+                Return Name
+            End Get
+        End Property
         ReadOnly Property FloorElements As IList(Of Element)
             Get
                 Return Building.GetFloorElements(Me)

@@ -82,7 +82,7 @@ Partial Public Class pnlNodeData
             .Items.Clear()
             .Items.Add(New XComboItem("-", Nothing))
             Dim myFloors As List(Of Floor) = _pnlDistribution.Project.Building.Floors.ToList
-            myFloors.ForEach(Sub(f As Floor) .Items.Add(New XComboItem(f.Name, f)))
+            myFloors.ForEach(Sub(f As Floor) .Items.Add(New XComboItem(f.ShortName, f)))
         End With
 
         CbInstType.Items.Clear()
@@ -92,7 +92,7 @@ Partial Public Class pnlNodeData
         lDescriptions.ForEach(Sub(d As Description) CbInstType.Items.Add(d.Text))
 
         CbNodeDescription.Items.Clear()
-        Dim lDesc = Descriptions.SharedLib.GetDescriptions(Descriptions.CategorySelectors.LoadDescriptions).ToList
+        Dim lDesc = Descriptions.SharedLib.GetDescriptions(Descriptions.CategorySelectors.Solar).ToList
         lDesc.ForEach(Sub(d As Description) CbNodeDescription.Items.Add(d.Text))
 
     End Sub
