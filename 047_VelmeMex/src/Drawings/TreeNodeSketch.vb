@@ -121,11 +121,17 @@ Namespace Drawings
             figures.Add(GetText(document))
 
             'add the box's connector line if there is a parent.
-            If Parent IsNot Nothing Then
+            If Parent IsNot Nothing AndAlso SketchParameters.ConnectorLinesType = ConnectorLinesType.Polyline Then
+                figures.Add(GetConnectorPolyline().ToVdPolyline(document))
+            ElseIf Parent IsNot Nothing Then
                 figures.Add(GetConnectorLine().ToVdline(document))
             End If
             'add the group bracket if the connector lines are diagonal and we have multiple children
             If SketchParameters.ConnectorLinesType = ConnectorLinesType.Diagonal AndAlso Me.Children.Count > 1 Then
+                figures.AddRange(GetChildrenGroupBracket().Select(Function(l) l.ToVdline(document)))
+            End If
+            'lines that run up to the centre are joined by the same bracket
+            If SketchParameters.ConnectorLinesType = ConnectorLinesType.ToCentreUp AndAlso Me.Children.Count > 1 Then
                 figures.AddRange(GetChildrenGroupBracket().Select(Function(l) l.ToVdline(document)))
             End If
 
@@ -188,6 +194,18 @@ Namespace Drawings
                 Return New Line(startPoint, endPoint)
             End If
 
+        End Function
+
+        ''' <summary>
+        ''' Polyline connector: from the top edge of this box up to mid-level between the levels,
+        ''' across to below the parent's centre and up to the parent's bottom edge.
+        ''' </summary>
+        Private Function GetConnectorPolyline() As VelmeMex.Geometry.Polyline
+            Dim parentNodeSketch = CType(Parent, TreeNodeSketch(Of T))
+            Dim startPoint = Point.PolarUp(SketchParameters.NodeBoxHeight / 2)
+            Dim endPoint = parentNodeSketch.Point.PolarDown(SketchParameters.NodeBoxHeight / 2)
+            Dim midLevel = startPoint.PolarUp(SketchParameters.VerticalClearance / 2 - SketchParameters.NodeBoxHeight / 2)
+            Return New VelmeMex.Geometry.Polyline(New Point() {startPoint, midLevel, New Point(endPoint.X, midLevel.Y), endPoint})
         End Function
 
         Public Function ToDocument() As vdDocument

@@ -29,7 +29,7 @@ Public Class pnlSwitchBoardTreeDiagram
             {
                 .NodeBoxWidth = 8.0,
                 .TextHeight1 = 0.3,
-                .ConnectorLinesType = ConnectorLinesType.Straight,
+                .ConnectorLinesType = ConnectorLinesType.Polyline,
                 .TextGetter = Function(n) n.ShortName
             }
         Dim sketch As TreeNodeSketch(Of Elements.DistributionNode) = TreeNodeSketch(Of Elements.DistributionNode).GetFrom(tree, params)
