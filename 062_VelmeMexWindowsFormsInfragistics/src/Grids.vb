@@ -87,6 +87,46 @@ Public Class Grids
     EditableGridStandardBehavior
   End Enum
 
+  ''' <summary>
+  ''' How a grid's columns order their rows when sorted.
+  ''' </summary>
+  Enum SortedBy
+    ''' <summary>By the numbers the cell texts hold, read in turn, so "3x2.5" comes before "3x10".</summary>
+    Column_Number
+  End Enum
+
+  ''' <summary>
+  ''' Sort comparer of SortedBy.Column_Number: compares two cells' texts run by run, number runs
+  ''' by their value and other runs as text.
+  ''' </summary>
+  Public Class NumberSortComparer
+    Implements IComparer
+
+    Private Shared ReadOnly Runs As New System.Text.RegularExpressions.Regex("\d+(\.\d+)?|\D+")
+
+    Public Function Compare(x As Object, y As Object) As Integer Implements IComparer.Compare
+      Dim a = Runs.Matches(CellText(x)), b = Runs.Matches(CellText(y))
+      For i = 0 To Math.Min(a.Count, b.Count) - 1
+        Dim na, nb As Double
+        Dim result As Integer
+        If Double.TryParse(a(i).Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, na) AndAlso
+           Double.TryParse(b(i).Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, nb) Then
+          result = na.CompareTo(nb)
+        Else
+          result = String.Compare(a(i).Value, b(i).Value, StringComparison.CurrentCultureIgnoreCase)
+        End If
+        If result <> 0 Then Return result
+      Next
+      Return a.Count.CompareTo(b.Count)
+    End Function
+
+    Private Shared Function CellText(o As Object) As String
+      If TypeOf o Is UltraGridCell Then o = CType(o, UltraGridCell).Value
+      If o Is Nothing OrElse o Is DBNull.Value Then Return ""
+      Return Convert.ToString(o, Globalization.CultureInfo.InvariantCulture)
+    End Function
+  End Class
+
   Public Shared Sub InitiateDisplayedColumns(Layout As UltraGridLayout,
                                              GridMode As Grids.GridMode,
                                              Optional ColumnsToShow As List(Of Column) = Nothing)

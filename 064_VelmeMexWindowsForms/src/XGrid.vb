@@ -150,6 +150,24 @@ Partial Public Class XGrid
     End Sub
 
 
+    ''' <summary>
+    ''' Constructor for UltraGrid with Infragistics Styling whose columns sort as sortedBy says.
+    ''' </summary>
+    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Public Sub New(ByVal grid As UltraGrid,
+              ByVal gridMode As Infragistics.Grids.GridMode,
+              ByVal language As String,
+              ByVal translations As Dictionary(Of String, Dictionary(Of String, String)),
+              ByVal resourceBaseName As String,
+              visibleColumns() As String,
+              sortedBy As Infragistics.Grids.SortedBy)
+        Me.New(grid, gridMode, language, translations, resourceBaseName, visibleColumns)
+        ' The resources are the caller's, as in the constructor above.
+        If _resourceManager IsNot Nothing Then _resourceManager = EmbeddedResources.GetResourceManager(System.Reflection.Assembly.GetCallingAssembly, resourceBaseName, language)
+        _SortedBy = sortedBy
+    End Sub
+    Private _SortedBy As Infragistics.Grids.SortedBy?
+
     '' Deprecated
     Public Sub New(ByVal Grid As UltraGrid,
                    ByVal GridMode As Infragistics.Grids.GridMode,
@@ -667,6 +685,13 @@ Partial Public Class XGrid
                 col.Hidden = True
             Next
         Next
+        If _SortedBy = Infragistics.Grids.SortedBy.Column_Number Then
+            For Each band As UltraGridBand In e.Layout.Bands
+                For Each col As UltraGridColumn In band.Columns
+                    col.SortComparer = New Infragistics.Grids.NumberSortComparer
+                Next
+            Next
+        End If
 
         '' If no visible columns are specified , then make all columns visible
         '--------------------------------------------------------------------------

@@ -64,7 +64,7 @@ Public Class frmIEC60502_2_SelectCable
 
         ' The grid is built with the ElotForm and Imax columns, which InitializeGridCables and
         ' UpdateControls address by name.
-        _xGridCables = New XGrid(GridCables, WindowsForms.Infragistics.Grids.GridMode.WithSortandFilter, Applications.Application.Current.Language, _Controls.Translations, Me.Name, {"ElotForm", "Imax"})
+        _xGridCables = New XGrid(GridCables, WindowsForms.Infragistics.Grids.GridMode.WithSortandFilter, Applications.Application.Current.Language, _Controls.Translations, Me.Name, {"ElotForm", "Imax"}, WindowsForms.Infragistics.Grids.SortedBy.Column_Number)
         _xGridCables.SetInitiateGridMethod(AddressOf InitializeGridCables)
 
         FillComboBoxes()
