@@ -197,10 +197,12 @@ Public Class SchemaInfo
         Optional PropertyType As PropType = PropType.Undefined,
         Optional DisplayZeroValues As Boolean = False,
         Optional ResourceFile As String = "",
-        Optional IsReadOnly As Boolean = False) As SchemaInfo
+        Optional IsReadOnly As Boolean = False,
+        Optional EditFormat As String = "") As SchemaInfo
 
         Dim lNewSchema As New SchemaInfo(defaultValue, symbol, Format, Min, Max, Increment, OldFieldName, Comments, StoreDecimalPlaces, Category, PropertyType, DisplayZeroValues, ResourceFile)
         lNewSchema.IsReadOnly = IsReadOnly
+        lNewSchema.EditFormat = EditFormat
         ' The hash is taken once at insertion. Changing a cached schema's fields afterwards
         ' leaves it in a bucket that no longer matches its hash.
         Dim lHash = lNewSchema.GetHashCode
@@ -239,6 +241,10 @@ Public Class SchemaInfo
     ''' The value is shown but not edited by the user.
     ''' </summary>
     Public IsReadOnly As Boolean = False
+    ''' <summary>
+    ''' The format while the value is edited; blank edits in Format.
+    ''' </summary>
+    Public EditFormat As String = ""
     Private Sub New(defaultValue As Object,
     Optional symbol As String = "",
     Optional Format As String = "",
@@ -298,6 +304,7 @@ Public Class SchemaInfo
         If sm.PropertyType <> PropertyType Then Return False
         If sm.DisplayZeroValues <> DisplayZeroValues Then Return False
         If sm.IsReadOnly <> IsReadOnly Then Return False
+        If sm.EditFormat <> EditFormat Then Return False
         Return True
     End Function
 

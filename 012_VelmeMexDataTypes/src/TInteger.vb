@@ -36,6 +36,31 @@ Public Class TInteger
 
     End Sub
 
+    ''' <summary>
+    ''' A whole number shown in format and edited in editFormat. With autoRange the range is the
+    ''' Integer's own; without it, minValue to maxValue, where a maxValue of Nothing sets no upper
+    ''' limit.
+    ''' </summary>
+    Public Sub New(defaultValue As Integer,
+                   autoRange As Boolean,
+                   Optional format As String = "",
+                   Optional editFormat As String = "",
+                   Optional minValue As Object = Decimal.MinValue,
+                   Optional maxValue As Object = Nothing,
+                   Optional [step] As Object = 1)
+
+        Me.Value = defaultValue
+        Me.Serialize = True
+        If autoRange Then
+            minValue = Integer.MinValue
+            maxValue = Integer.MaxValue
+        End If
+        If maxValue Is Nothing Then maxValue = Decimal.MaxValue
+
+        Me.SchemaInfo = SchemaInfo.GetSchemaInfo(defaultValue, "", format, minValue, maxValue, [step], , , , , SchemaInfo.PropType.NumericUpDown, True, , , editFormat)
+
+    End Sub
+
     Public Property Serialize As Boolean Implements ISerializableType.Serialize
 
     Public Property SerializedValue As Object Implements ISerializableType.SerializedValue

@@ -10,13 +10,13 @@ Imports VelmeMex.Applications
 ''' </summary>
 Public Class Settings
     Implements ISerializable
-    Private _ModulePosition As TInteger = New TInteger(value:=Elements.PVArray_Symbol.PVModulePosition.Vertical, format:="", Min:=0)
+    Private _ModulePosition As TInteger = New TInteger(defaultValue:=Elements.PVArray_Symbol.PVModulePosition.Vertical, autoRange:=False, format:="", editFormat:="", minValue:=0)
     ''' <summary>
     ''' Row and module counts start at 1, so a layout never has zero rows or an empty row.
     ''' </summary>
-    Private _NoOfRows As TInteger = New TInteger(value:=1, format:="N2", Min:=1, Increment:=1)
-    Private _NoOfModulesPerRow As TInteger = New TInteger(1, format:="N1", Min:=1, Increment:=1)
-    Private _NoOfModulesPerPVString As TInteger = New TInteger(25, format:="N1", Min:=1, Increment:=1)
+    Private _NoOfRows As TInteger = New TInteger(defaultValue:=1, autoRange:=False, format:="N2", editFormat:="N0", minValue:=1, maxValue:=Nothing, step:=1)
+    Private _NoOfModulesPerRow As TInteger = New TInteger(1, autoRange:=False, format:="N1", editFormat:="N0", minValue:=1, maxValue:=Nothing, step:=1)
+    Private _NoOfModulesPerPVString As TInteger = New TInteger(25, autoRange:=False, format:="N1", editFormat:="N0", minValue:=1, maxValue:=Nothing, step:=1)
     Private _PVArrayCorridorWidth As TDoubleU = New TDoubleU(3, unit:=801, format:="N2", Min:=1, Increment:=0.1)
     ''' <summary>
     ''' How many times the array height is left free to avoid shading. It has no upper limit and
@@ -30,7 +30,7 @@ Public Class Settings
     ''' <summary>
     ''' The default installation kind is PhotoVoltaicPark.
     ''' </summary>
-    Private _PhotoVoltaicInstallation As TInteger = New TInteger(value:=PhotoVoltaicInstallationKind.PhotoVoltaicPark, format:="", Min:=0)
+    Private _PhotoVoltaicInstallation As TInteger = New TInteger(defaultValue:=PhotoVoltaicInstallationKind.PhotoVoltaicPark, autoRange:=False, format:="", editFormat:="", minValue:=0)
     Private _PVNetMeteringPackageGUID As TString = New TString(value:="")
     Private _DefaultlibPVModuleModelGUID As TString = New TString(value:="4e21244d-15c4-4dd1-9a2d-97f3c2c32f3a")
     Private _DefaultlibInverterModelGUID As TString = New TString(value:="d876cfc4-e476-4d4a-b27c-dff48b9080b0")

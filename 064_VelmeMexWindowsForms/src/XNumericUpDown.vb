@@ -238,6 +238,8 @@ Public Class XNumericUpDown
                 ' A format such as "n3" gives 3 decimal places.
                 Integer.TryParse(schema.Format.ToLowerInvariant.Replace("n", ""), deci)
                 _NumericUpDown.DecimalPlaces = deci
+                ' An edit format, where the schema has one, gives the decimals while editing.
+                If Not String.IsNullOrEmpty(schema.EditFormat) AndAlso Integer.TryParse(schema.EditFormat.ToLowerInvariant.Replace("n", ""), deci) Then _NumericUpDown.DecimalPlaces = deci
                 _NumericUpDown.Minimum = CDec(schema.Min)
                 _NumericUpDown.Maximum = CDec(schema.Max)
                 If _NumericUpDown.ReadOnly = False Then
