@@ -13,9 +13,11 @@ Public Class TBoolean
                    Optional Category As String = "",
                    Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.BooleanCombo,
                    Optional Format As String = "YesNo",
-                   Optional ResourceFile As String = "")
+                   Optional ResourceFile As String = "",
+                   Optional AllowDBNull As Boolean = False)
         Me.Value = value
         Me.Serialize = serialize
+        Me.AllowDBNull = AllowDBNull
 
         ' The range is fixed at 0 to 1 with step 1, one step per state. The Boolean becomes
         ' the schema default, so True and False wrappers get separate cached schemas.
@@ -32,9 +34,16 @@ Public Class TBoolean
         Set(value As Object)
             ' CBool takes "True" or "False" text or a number, where any nonzero number is
             ' True. Nothing gives False.
+            If AllowDBNull AndAlso TInteger.IsNullValue(value) Then Return
             Me.Value = CBool(value)
         End Set
     End Property
+
+    ''' <summary>
+    ''' A stored value that is empty (Nothing, DBNull or blank text) leaves Value as it is,
+    ''' rather than failing to convert.
+    ''' </summary>
+    Public Property AllowDBNull As Boolean
 
     Public Property SchemaInfo As SchemaInfo Implements IHasSchemaInfo.SchemaInfo
 

@@ -46,10 +46,12 @@ Public Class TDouble
                    Optional Category As String = "",
                    Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.NumericUpDown,
                    Optional DisplayZeroValues As Boolean = False,
-                   Optional ResourceFile As String = "")
+                   Optional ResourceFile As String = "",
+                   Optional CanBeNull As Boolean = False)
 
         Me.Value = value
         Me.Serialize = serialize
+        Me.CanBeNull = CanBeNull
 
         ' Create the schema Info portion
         Me.SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, , Category, PropertyType, DisplayZeroValues, ResourceFile)
@@ -65,9 +67,16 @@ Public Class TDouble
         Set(value As Object)
             ' CDbl accepts numbers and numeric strings, and Nothing gives 0. The result then
             ' passes through the setter's clamping.
+            If CanBeNull AndAlso TInteger.IsNullValue(value) Then Return
             Me.Value = CDbl(value)
         End Set
     End Property
+
+    ''' <summary>
+    ''' A stored value that is empty (Nothing, DBNull or blank text) leaves Value as it is,
+    ''' rather than reading as 0.
+    ''' </summary>
+    Public Property CanBeNull As Boolean
 
     Public Property SchemaInfo As SchemaInfo Implements IHasSchemaInfo.SchemaInfo
 

@@ -24,11 +24,13 @@ Public Class TInteger
                    Optional Category As String = "",
                    Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.NumericUpDown,
                    Optional ResourceFile As String = "",
-                   Optional IsReadOnly As Boolean = False)
+                   Optional IsReadOnly As Boolean = False,
+                   Optional CanBeNull As Boolean = False)
 
 
         Me.Value = value
         Me.Serialize = serialize
+        Me.CanBeNull = CanBeNull
 
 
         ' Create the schema Info portion
@@ -70,9 +72,20 @@ Public Class TInteger
         Set(value As Object)
             ' CInt rounds halves to even, so 2.5 becomes 2 and 3.5 becomes 4. It throws
             ' OverflowException outside the Integer range.
+            If CanBeNull AndAlso IsNullValue(value) Then Return
             Me.Value = CInt(value)
         End Set
     End Property
+
+    ''' <summary>
+    ''' A stored value that is empty (Nothing, DBNull or blank text) leaves Value as it is,
+    ''' rather than failing to convert.
+    ''' </summary>
+    Public Property CanBeNull As Boolean
+
+    Friend Shared Function IsNullValue(value As Object) As Boolean
+        Return value Is Nothing OrElse value Is DBNull.Value OrElse (TypeOf value Is String AndAlso String.IsNullOrWhiteSpace(CStr(value)))
+    End Function
 
     Public Property SchemaInfo As SchemaInfo Implements IHasSchemaInfo.SchemaInfo
 

@@ -44,9 +44,9 @@ Namespace Elements
 
         Protected _ParentNode As Object
 
-        Protected _Phases As New TInteger(Value:=3, Comments:="", Min:=Decimal.MinValue, Max:=Decimal.MaxValue, Increment:=1, Category:="", symbol:="", PropertyType:=SchemaInfo.PropType.Variable)
-        Protected _HasInverter As New TBoolean(Value:=False, Comments:="", PropertyType:=SchemaInfo.PropType.Fixed, Format:="YesNo")
-        Protected _InverterFrequency As New TDouble(Value:=60, Comments:="", Min:=1, Max:=1000, Increment:=1, Category:="", symbol:="", PropertyType:=SchemaInfo.PropType.Variable, Format:="")
+        Protected _Phases As New TInteger(Value:=3, Comments:="", Min:=Decimal.MinValue, Max:=Decimal.MaxValue, Increment:=1, Category:="", CanBeNull:=True, symbol:="", PropertyType:=SchemaInfo.PropType.Variable)
+        Protected _HasInverter As New TBoolean(Value:=False, AllowDBNull:=True, Comments:="", PropertyType:=SchemaInfo.PropType.Fixed, Format:="YesNo")
+        Protected _InverterFrequency As New TDouble(Value:=60, Comments:="", Min:=1, Max:=1000, Increment:=1, Category:="", CanBeNull:=True, symbol:="", PropertyType:=SchemaInfo.PropType.Variable, Format:="")
         Protected _SubNodes As New TList(Of DistributionNode)
 
         Private _Ik_calculatedSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0.0, "", "N1", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", SchemaInfo.PropType.Calculated, False, "")
