@@ -76,6 +76,13 @@ Public Class Section
         Landscape
         ''' <summary>A section's default orientation, the one New gives when none is named.</summary>
         [Default] = Portrait
+        ''' <summary>
+        ''' Left to the program: sections size their tables to the page's net width, so nothing
+        ''' chooses after them; the default orientation.
+        ''' </summary>
+        Auto = [Default]
+        ''' <summary>The current program's report orientation: its default, no setting changes it.</summary>
+        currentApp = [Default]
     End Enum
 
     Public Enum PageNumberFormats

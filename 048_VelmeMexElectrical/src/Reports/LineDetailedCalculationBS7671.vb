@@ -39,7 +39,7 @@ Namespace Reports
         ''' </summary>
         Public Sub New(Document As Document, ByVal project As ElectricalProject, ByVal listPinakes As ExtendedList(Of Pinakas))
 
-            MyBase.New("", PageOrientations.Portrait, PaperSizes.A4)
+            MyBase.New("", PageOrientations.Auto, PaperSizes.A4)
 
             ' The string resource is chosen by the current application language.
             _strings = New Localization.LocalizedStrings($"ElectricalDesign\rptLineDetailedCalculation_{Applications.Application.Current.Language}")
@@ -55,7 +55,7 @@ Namespace Reports
         End Sub
         Public Sub New(Document As Document, ByVal project As ElectricalProject, ByVal listCircuits As ExtendedList(Of Circuit))
 
-            MyBase.New("", PageOrientations.Portrait, PaperSizes.A4)
+            MyBase.New("", PageOrientations.Auto, PaperSizes.A4)
 
             _strings = New Localization.LocalizedStrings($"ElectricalDesign\rptLineDetailedCalculation_{Applications.Application.Current.Language}")
 

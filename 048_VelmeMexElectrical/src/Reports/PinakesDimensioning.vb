@@ -40,7 +40,7 @@ Namespace Reports
 		Sub New(Document As Document, Project As ElectricalProject, Pinakes As ExtendedList(Of Pinakas))
 			' The margins are set to zero so that each drawing's PDF page can use the whole A4
 			' sheet.
-			MyBase.new("", PageOrientations.Portrait, PaperSizes.A4, -1)
+			MyBase.new("", PageOrientations.Auto, PaperSizes.A4, -1)
 
 			' The string table is picked by report type name and current language, so renaming the
 			' class changes which file is loaded.

@@ -21,7 +21,7 @@ Namespace Reports
 		''' <param name="document">The Document in which the report will be printed.</param>
 		''' <param name="project">The electrical project in which the report belongs.</param>
 		Public Sub New(document As Document, project As ElectricalProject)
-			MyBase.New("", PageOrientations.Portrait, PaperSizes.A4, -1)
+			MyBase.New("", PageOrientations.Auto, PaperSizes.A4, -1)
 			_strings = New LocalizedStrings($"ElectricalDesign\rpt{ TypeName(Me) }_{ Application.Current.Language }")
 			_project = project
 			_doc = document

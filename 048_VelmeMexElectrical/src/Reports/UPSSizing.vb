@@ -23,7 +23,7 @@ Namespace Reports
 
         Public Sub New(Document As Document, project As ElectricalProject)
             ' The base title is empty here and is set from the localized strings just below.
-            MyBase.New("", PageOrientations.Portrait, PaperSizes.A4, -1)
+            MyBase.New("", PageOrientations.currentApp, PaperSizes.A4, -1)
             ' The resource name is built from the class name, so renaming the class changes which
             ' strings file is loaded.
             _strings = New LocalizedStrings("ElectricalDesign\rpt" & TypeName(Me) & "_" & Application.Current.Language)
