@@ -176,7 +176,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             Dim LegendHeight As Double = Me.Legend.PrecalculatedHeight
             ' d is the margin kept between the legend box and the axes edges, converted to natural
             ' units.
-            Dim d As Double = 1.0 ' one drawing millimetre: the chart is drawn in millimetres
+            Dim d As Double = Geometry.Unit.GetNaturalValuefromString("1udmm", Document)
 
             ' Γεμίζει τη λίστα με τις καμπύλες που έχουν θέση πάνω στο διάγραμμα
             Dim CurvesOnChart As New List(Of Geometry.Polyline)
