@@ -82,6 +82,8 @@ Partial Public Class frmSelectAccessory
     InitializeComponent()
     _Units = Units
     _MultiSelect = MultiSelect
+    ' Several families are chosen by checking their nodes (SelectedAccessories reads the checked nodes).
+    MyTree.CheckBoxes = MultiSelect
 
     ' Localization runs before the title is read from the translated strings.
     _Controls = New XControlList(Me, Me.Name, Applications.Application.Current.Language, False)

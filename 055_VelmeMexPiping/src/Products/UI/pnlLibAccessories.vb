@@ -26,7 +26,8 @@ Namespace Products.UI
 
         ''' <summary>
         ''' Fills the tree with the library's families that pass the filter (all for Nothing) and,
-        ''' when given, are among includedFamilies: each under the node of its category, the
+        ''' when given (not Nothing or empty: frmSelectAccessory hands empty lists when it has no
+        ''' restriction), are among includedFamilies: each under the node of its category, the
         ''' categories nested as in the library. A family whose category is not among
         ''' includedCategories (when given) goes to the top level. Family nodes carry the family,
         ''' category nodes the category, as Tag; the node whose tag is selectedNodeTag is selected.
@@ -41,10 +42,10 @@ Namespace Products.UI
             tree.Nodes.Clear()
             Dim categoryNodes As New Dictionary(Of Models.Category, TreeNode)
             For Each family In library.FindAccessories(filter)
-                If includedFamilies IsNot Nothing AndAlso Not includedFamilies.Contains(family) Then Continue For
+                If includedFamilies IsNot Nothing AndAlso includedFamilies.Count > 0 AndAlso Not includedFamilies.Contains(family) Then Continue For
                 Dim category = family.Category
                 Dim parentNodes As TreeNodeCollection = tree.Nodes
-                If category IsNot Nothing AndAlso (includedCategories Is Nothing OrElse includedCategories.Contains(category)) Then
+                If category IsNot Nothing AndAlso (includedCategories Is Nothing OrElse includedCategories.Count = 0 OrElse includedCategories.Contains(category)) Then
                     parentNodes = GetCategoryNode(tree, category, categoryNodes).Nodes
                 End If
                 parentNodes.Add(New TreeNode(family.Name) With {.Tag = family})
