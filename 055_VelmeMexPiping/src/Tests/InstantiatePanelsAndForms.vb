@@ -31,6 +31,23 @@ Namespace Tests
         Dim accessoryDialog = New Products.UI.frmSelectAccessory(New Units(), True, Nothing)
     End Sub
 
+    ''' <summary>
+    ''' Added to the project from the library (Pipe Accessories, Add accessory from lib): with no
+    ''' filter the chooser lists every family of the library, and the families are chosen by
+    ''' checking their nodes.
+    ''' </summary>
+    <TestMethod>
+    Public Sub frmSelectAccessory_ListsTheLibraryFamiliesToCheck()
+        Using dialog = New Products.UI.frmSelectAccessory(New Units())
+            Dim tree = CType(dialog.Controls.Find("MyTree", True).Single, System.Windows.Forms.TreeView)
+            Dim families = WindowsForms.Treeview.GetAllNodes(tree).Where(Function(n) TypeOf n.Tag Is Products.PipeAccessoryTable).ToList
+            Assert.IsTrue(families.Count > 0)
+            Assert.IsTrue(tree.CheckBoxes)
+            families.Last.Checked = True
+            CollectionAssert.AreEqual({families.Last.Tag}, dialog.SelectedAccessories)
+        End Using
+    End Sub
+
     <TestMethod>
     Public Sub pnlPipingSystems()
         Dim systemsPanel = New UI.pnlPipingSystems(Abbreviations.prji)
