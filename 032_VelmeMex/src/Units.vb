@@ -83,6 +83,7 @@ Public Class Units
 					o.Add(5401, "kWh")
 					o.Add(3401, "lit")
 					o.Add(3402, "gal")
+					o.Add(3403, "m³")
 					o.Add(6101, "μF/km")
 					o.Add(4701, "mA")
 					o.Add(4101, "A")
@@ -104,6 +105,7 @@ Public Class Units
 					o.Add(5101, "VA")
 					o.Add(901, "Kcal")
 					o.Add(902, "J")
+					o.Add(905, "MJ")
 					o.Add(903, "kWh")
 					o.Add(904, "Btu")
 					o.Add(3801, "kj/kg")
@@ -133,6 +135,7 @@ Public Class Units
 					o.Add(1903, "kBtu/h")
 					o.Add(3001, "m²/s")
 					o.Add(3002, "ft²/s")
+					o.Add(3003, "cSt")
 					o.Add(4901, "A²·s")
 					o.Add(802, "ft")
 					o.Add(801, "m")
@@ -160,6 +163,7 @@ Public Class Units
 					o.Add(3701, "bar")
 					o.Add(3702, "kPa")
 					o.Add(3703, "psi")
+					o.Add(3704, "mWS")
 					o.Add(6201, "Ohm/km")
 					o.Add(4401, "RPM")
 					o.Add(9001, "db(A)")
@@ -868,12 +872,16 @@ Public Class Units
 					baseValue = nValue
 				Case Capacity.gal
 					baseValue = nValue * 3.846
+				Case Capacity.m3
+					baseValue = nValue * 1000
 			End Select
 			Select Case ToUnit
 				Case Capacity.lit
 					result = baseValue
 				Case Capacity.gal
 					result = baseValue / 3.846
+				Case Capacity.m3
+					result = baseValue / 1000
 			End Select
 			Return result
 		End Function
@@ -961,6 +969,8 @@ Public Class Units
 					baseValue = nValue * 3600000
 				Case Energy.Joule
 					baseValue = nValue
+				Case Energy.MJ
+					baseValue = nValue * 1000000
 			End Select
 			Select Case ToUnit
 				Case Energy.Btu
@@ -971,6 +981,8 @@ Public Class Units
 					result = baseValue / 3600000
 				Case Energy.Joule
 					result = baseValue
+				Case Energy.MJ
+					result = baseValue / 1000000
 			End Select
 			Return result
 		End Function
@@ -1146,12 +1158,16 @@ Public Class Units
 					baseValue = nValue
 				Case KinematicViscocity.ft2_per_second
 					baseValue = nValue * 0.093
+				Case KinematicViscocity.Centistokes
+					baseValue = nValue * 0.000001
 			End Select
 			Select Case ToUnit
 				Case KinematicViscocity.m2_per_second
 					result = baseValue
 				Case KinematicViscocity.ft2_per_second
 					result = baseValue / 0.093
+				Case KinematicViscocity.Centistokes
+					result = baseValue / 0.000001
 			End Select
 			Return result
 		End Function
@@ -1265,6 +1281,8 @@ Public Class Units
 					baseValue = nValue * 0.01
 				Case Pressure.psi
 					baseValue = nValue * 0.0689
+				Case Pressure.mH2O
+					baseValue = nValue * 0.0980665
 			End Select
 			Select Case ToUnit
 				Case Pressure.bar
@@ -1273,6 +1291,8 @@ Public Class Units
 					result = baseValue / 0.01
 				Case Pressure.psi
 					result = baseValue / 0.0689
+				Case Pressure.mH2O
+					result = baseValue / 0.0980665
 			End Select
 			Return result
 		End Function
@@ -1973,6 +1993,8 @@ Public Class Units
 		CelsiusDegrees = 201
 		FahreneitDegrees = 202
 		KelvinDegrees = 203
+		''' <summary>Degrees Celsius (centigrade).</summary>
+		Centigrades = CelsiusDegrees
 	End Enum
 
 	''' <summary>
@@ -1990,6 +2012,8 @@ Public Class Units
 		CFM
 		''' <summary>Cubic metres per second, the SI unit the psychrometric calculations take.</summary>
 		m3_per_s
+		''' <summary>Cubic metres per second (as m3_per_s).</summary>
+		m3_s = m3_per_s
 	End Enum
 	''' <summary>The unit code of cubic metres per second of air.</summary>
 	Public Const m3_s As Integer = AirFlowRate.m3_per_s
@@ -2007,6 +2031,8 @@ Public Class Units
 		gpm
 		liters_per_minute
 		liters_per_hour
+		''' <summary>Cubic metres per hour (as m3_per_hour).</summary>
+		m3_h = m3_per_hour
 	End Enum
 	Public Enum CircuitWaterFlowRate
 		liters_per_hour = Categories.CircuitWaterFlowRate + 1
@@ -2014,11 +2040,15 @@ Public Class Units
 		liters_per_second
 		''' <summary>Cubic metres per hour (valve Kv values are given in m³/h).</summary>
 		m3_per_h
+		''' <summary>Litres per hour (as liters_per_hour).</summary>
+		l_h = liters_per_hour
 	End Enum
 
 	Public Enum Velocity
 		Meters_per_second = Categories.Velocity + 1
 		Feet_per_minute
+		''' <summary>Metres per second (as Meters_per_second).</summary>
+		m_per_s = Meters_per_second
 	End Enum
 	Public Enum FrictionLoss
 		mmWS_per_m = Categories.FrictionLoss + 1
@@ -2032,6 +2062,8 @@ Public Class Units
 		mbar_per_m = Categories.FrictionLoss + 3
 		psi_per_100_feet
 		mWS_per_m
+		''' <summary>Millimetres of water column per metre (as mmWS_per_m).</summary>
+		mmH2Ο_per_m = mmWS_per_m
 	End Enum
 	Public Enum WaterPressureDrop
 		mWS = Categories.WaterPressureDrop + 1
@@ -2095,6 +2127,8 @@ Public Class Units
 		Joule
 		kWh
 		Btu
+		''' <summary>Megajoule: 1 MJ = 1 000 000 J.</summary>
+		MJ
 	End Enum
 
 	Public Enum Force
@@ -2110,6 +2144,8 @@ Public Class Units
 	Public Enum WeightPerArea
 		kg_per_m2 = Categories.WeightPerArea + 1
 		lbs_per_ft2
+		''' <summary>Kilograms per square metre (as kg_per_m2).</summary>
+		kgPerm2 = kg_per_m2
 	End Enum
 
 	Public Enum ThermalTransmittance
@@ -2117,12 +2153,16 @@ Public Class Units
 		kcal_per_h_m2_C
 		Btu_per_h_m2_C
 		Btu_per_h_ft2_F
+		''' <summary>W/(m²·K) (as watt_per_m2_K).</summary>
+		w_per_m2_k = watt_per_m2_K
 	End Enum
 	Public Enum LinearThermalTransmittance
 		watt_per_m_k = Categories.LinearThermalTransmittance + 1
 		kcal_per_h_m_C
 		Btu_per_h_m_C
 		Btu_per_h_ft_F
+		''' <summary>W/(m·K) (as watt_per_m_k).</summary>
+		w_per_m_per_k = watt_per_m_k
 	End Enum
 	Public Enum ThermalResistance
 		m2_K_per_W = Categories.ThermalResistance + 1
@@ -2134,11 +2174,15 @@ Public Class Units
 	Public Enum Density
 		kg_per_m3 = Categories.Density + 1
 		lb_per_ft3
+		''' <summary>Kilograms per cubic metre (as kg_per_m3).</summary>
+		kgPerm3 = kg_per_m3
 	End Enum
 
 	Public Enum SpecificHeat
 		kJ_per_kg_K = Categories.SpecificHeat + 1
 		btu_per_lb_F
+		''' <summary>kJ/(kg·°C): a step of one °C is one K (as kJ_per_kg_K).</summary>
+		kJ_kgC = kJ_per_kg_K
 	End Enum
 	Public Enum Stress
 		N_per_mm2 = Categories.Stress + 1
@@ -2182,6 +2226,8 @@ Public Class Units
 		kcal_per_h_m_C
 		btu_per_h_m_C
 		btu_per_h_ft_F
+		''' <summary>W/(m·K) (as watt_per_m_k).</summary>
+		w_per_m_per_k = watt_per_m_k
 	End Enum
 	Public Enum AirFrictionLoss
 		Pa_per_m = Categories.AirFrictionLoss + 1
@@ -2190,6 +2236,8 @@ Public Class Units
 	Public Enum AirPressureDrop
 		Pa = Categories.AirPressureDrop + 1
 		mmWS
+		''' <summary>Pascal (as Pa).</summary>
+		PressureInPa = Pa
 	End Enum
 	Public Enum AirTightness
 		m3_per_m2_per_hour = Categories.AirTightness + 1
@@ -2198,6 +2246,8 @@ Public Class Units
 	Public Enum KinematicViscocity
 		m2_per_second = Categories.KinematicViscocity + 1
 		ft2_per_second
+		''' <summary>Centistokes: 1 cSt = 1 mm²/s = 0.000001 m²/s.</summary>
+		Centistokes
 	End Enum
 	Public Enum AirAbsoluteHumidity
 		g_per_kg = Categories.AirAbsoluteHumidity + 1
@@ -2205,6 +2255,8 @@ Public Class Units
 	Public Enum HeatCapacityPerArea
 		kJ_per_m2_K = Categories.HeatCapacityPerArea + 1
 		btu_per_ft2_F
+		''' <summary>kJ/(m²·K) (as kJ_per_m2_K).</summary>
+		kJ_m2K = kJ_per_m2_K
 	End Enum
 
 	Public Enum Typography
@@ -2221,6 +2273,8 @@ Public Class Units
 	Public Enum Capacity
 		lit = Categories.Capacity + 1
 		gal
+		''' <summary>Cubic metres: 1 m³ = 1000 lit.</summary>
+		m3
 	End Enum
 
 	Public Enum OilConsumption
@@ -2233,6 +2287,8 @@ Public Class Units
 		bar = Categories.Pressure + 1
 		kPa
 		psi
+		''' <summary>Metres of water column: 1 mH2O = 9.80665 kPa = 0.0980665 bar.</summary>
+		mH2O
 	End Enum
 	Public Enum Enthalpy
 		kj_per_kg = Categories.Enthalpy + 1

@@ -87,32 +87,32 @@ Public Class pnlUnits
 
     Public Sub FillComboControls()
 
-        FillComboUnit(ComboUnitAirPressureDrop, Units.AirPressureDrop.Pa)
-        FillComboUnit(ComboUnitAirFlow, Units.AirFlowRate.m3_per_hour)
+        FillComboUnit(ComboUnitAirPressureDrop, Units.AirPressureDrop.PressureInPa)
+        FillComboUnit(ComboUnitAirFlow, Units.AirFlowRate.m3_s)
         FillComboUnit(ComboUnitCurrency, Units.Currency.Euro)
-        FillComboUnit(ComboUnitCapacity, Units.Capacity.lit)
-        FillComboUnit(ComboUnitDensity, Units.Density.kg_per_m3)
-        FillComboUnit(ComboUnitEnergy, Units.Energy.Joule)
+        FillComboUnit(ComboUnitCapacity, Units.Capacity.m3)
+        FillComboUnit(ComboUnitDensity, Units.Density.kgPerm3)
+        FillComboUnit(ComboUnitEnergy, Units.Energy.MJ)
         FillComboUnit(ComboUnitLength, Units.Length.Meter)
-        FillComboUnit(ComboUnitPower, Units.Power.Watt)
+        FillComboUnit(ComboUnitPower, Units.Power.kW)
         FillComboUnit(ComboUnitPressureDrop, Units.WaterPressureDrop.kPa)
-        FillComboUnit(ComboUnitFrictionLoss, Units.FrictionLoss.mmWS_per_m)
-        FillComboUnit(ComboUnitSpecificHeat, Units.SpecificHeat.kJ_per_kg_K)
-        FillComboUnit(ComboUnitHeatCapacityPerArea, Units.HeatCapacityPerArea.kJ_per_m2_K)
-        FillComboUnit(ComboUnitPressure, Units.Pressure.kPa)
-        FillComboUnit(ComboUnitTemperature, Units.Temperature.CelsiusDegrees)
+        FillComboUnit(ComboUnitFrictionLoss, Units.FrictionLoss.mmH2Ο_per_m)
+        FillComboUnit(ComboUnitSpecificHeat, Units.SpecificHeat.kJ_kgC)
+        FillComboUnit(ComboUnitHeatCapacityPerArea, Units.HeatCapacityPerArea.kJ_m2K)
+        FillComboUnit(ComboUnitPressure, Units.Pressure.mH2O)
+        FillComboUnit(ComboUnitTemperature, Units.Temperature.Centigrades)
         FillComboUnit(ComboUnitThermalResistance, Units.ThermalResistance.m2_k_per_w)
-        FillComboUnit(ComboUnitThermalTransmittance, Units.ThermalTransmittance.watt_per_m2_K)
-        FillComboUnit(ComboUnitVelocity, Units.Velocity.Meters_per_second)
-        FillComboUnit(ComboUnitWaterFlow, Units.WaterFlowRate.m3_per_hour)
-        FillComboUnit(ComboUnitCircuitWaterFlow, Units.CircuitWaterFlowRate.liters_per_hour)
+        FillComboUnit(ComboUnitThermalTransmittance, Units.ThermalTransmittance.w_per_m2_k)
+        FillComboUnit(ComboUnitVelocity, Units.Velocity.m_per_s)
+        FillComboUnit(ComboUnitWaterFlow, Units.WaterFlowRate.m3_h)
+        FillComboUnit(ComboUnitCircuitWaterFlow, Units.CircuitWaterFlowRate.l_h)
         FillComboUnit(ComboUnitWeight, Units.Weight.Kg)
-        FillComboUnit(ComboUnitWeightPerArea, Units.WeightPerArea.kg_per_m2)
+        FillComboUnit(ComboUnitWeightPerArea, Units.WeightPerArea.kgPerm2)
         FillComboUnit(ComboUnitHeatTransfer, Units.HeatTransfer.watt_per_K)
-        FillComboUnit(ComboUnitLinearThermalTransmittance, Units.LinearThermalTransmittance.watt_per_m_k)
-        FillComboUnit(ComboUnitThermalConductivity, Units.ThermalConductivity.watt_per_m_k)
+        FillComboUnit(ComboUnitLinearThermalTransmittance, Units.LinearThermalTransmittance.w_per_m_per_k)
+        FillComboUnit(ComboUnitThermalConductivity, Units.ThermalConductivity.w_per_m_per_k)
         FillComboUnit(ComboUnitHeatFlowRate, Units.HeatFlowRate.w_per_m2)
-        FillComboUnit(ComboUnitViscocity, Units.KinematicViscocity.m2_per_second)
+        FillComboUnit(ComboUnitViscocity, Units.KinematicViscocity.Centistokes)
 
     End Sub
     Public Sub FillComboUnit(Combo As System.Windows.Forms.ComboBox, UnitEnum As [Enum])
@@ -127,8 +127,11 @@ Public Class pnlUnits
         ' Clearing first lets a repeat call refill the list without duplicates.
         Combo.Items.Clear()
 
+        ' A unit that stands under two names (Pa and PressureInPa) is listed once.
+        Dim listed As New HashSet(Of Integer)
         For Each CurEnum As Object In aAllEnums
             Dim iVal As Integer = CInt(CurEnum)
+            If Not listed.Add(iVal) Then Continue For
 
             ' Under category 800 the values 803, 804 and 805 are never listed, so a stored unit
             ' holding one of them has no matching item.
