@@ -109,6 +109,38 @@ Partial Public Class XGrid
     End Sub
 
     ''' <summary>
+    ''' Kinds of grid by where their rows are edited.
+    ''' </summary>
+    Public Enum GridKind
+        ''' <summary>The grid's own cells are where values are edited (the mode decides whether they may be).</summary>
+        Normal
+        ''' <summary>A row is edited in a window its owner opens (an edit button, a menu): a click selects the row.</summary>
+        WithOpenEditWindow
+    End Enum
+
+    ''' <summary>
+    ''' Where the rows are edited; set by the constructor that takes a kind.
+    ''' </summary>
+    Public ReadOnly Property Kind As GridKind = GridKind.Normal
+
+    ''' <summary>
+    ''' Constructor for UltraGrid with Infragistics Styling, for a grid of one band of the given kind.
+    ''' </summary>
+    ''' <param name="kind">WithOpenEditWindow: a click on a cell selects its row, which the owner edits in its own window</param>
+    Public Sub New(ByVal grid As UltraGrid,
+              ByVal gridMode As Infragistics.Grids.GridMode,
+              ByVal language As String,
+              ByVal translations As Dictionary(Of String, Dictionary(Of String, String)),
+              ByVal resourceBaseName As String,
+              ByVal visibleColumns() As String,
+              ByVal kind As GridKind)
+        Me.New(grid, gridMode, language, translations, resourceBaseName, visibleColumns, 1)
+        ' The resources are the caller's, as in the constructor above.
+        If _resourceManager IsNot Nothing Then _resourceManager = EmbeddedResources.GetResourceManager(System.Reflection.Assembly.GetCallingAssembly, resourceBaseName, language)
+        _Kind = kind
+    End Sub
+
+    ''' <summary>
     ''' Constructor for UltraGrid with Infragistics Styling.
     ''' </summary>
     ''' <param name="grid">Ultragrid</param>
@@ -651,6 +683,8 @@ Partial Public Class XGrid
     End Sub
 
     Private Sub _Grid_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs)
+
+        If Kind = GridKind.WithOpenEditWindow Then e.Layout.Override.CellClickAction = CellClickAction.RowSelect
 
         e.Layout.CellHottrackInvalidationStyle = CType(2, CellHottrackInvalidationStyle)
 

@@ -19,7 +19,7 @@ Public Class UrlList
         Fonts.SetFont(Me, True)
         Dim [Mode] As Grids.GridMode = Grids.GridMode.Normal
         If (CanEdit) Then [Mode] = Grids.GridMode.Edit
-        _xUrls = New XGrid(GridUrls, [Mode], Nothing, _Language, _Controls.Translations, Me.Name, {"UNBOUND_Go", "Target", "Language", "Company", "Kind"}, 1)
+        _xUrls = New XGrid(GridUrls, [Mode], _Language, _Controls.Translations, Me.Name, {"UNBOUND_Go", "Target", "Language", "Company", "Kind"}, XGrid.GridKind.WithOpenEditWindow)
         _xUrls.SetInitiateGridMethod(AddressOf InitiateGridUrls)
         ' Binds an empty list, so _LastSource and the grid hold a list even when no Source is
         ' given.
