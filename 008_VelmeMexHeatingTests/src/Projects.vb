@@ -9,6 +9,7 @@ Imports VelmeMex.Heating.Tools
 Imports VelmeMex.Piping
 Imports VelmeMex.Projects
 Imports VelmeMex.Tests
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 ''' <summary>
 ''' Every test in this class shares the single TestBed.Current (main form and project), so state

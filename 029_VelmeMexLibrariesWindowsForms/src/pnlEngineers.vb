@@ -10,6 +10,7 @@ Imports VelmeMex.Localization
 Imports VelmeMex.TSystem
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.WindowsForms.Infragistics.Grids
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Public Class pnlEngineers
 	Implements IHasHelp, IDataChanger, ISetsHistoryCheckPoints, IHasToolSet, IReceivesActions, ILocalizable, ILazyInitializable

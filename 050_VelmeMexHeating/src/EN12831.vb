@@ -694,10 +694,10 @@ Public Class EN12831
         result &= String.Format(" = {0} / {1})", surface.Area.ToString("N2"), (0.5 * surface.Perimeter).ToString("N2"))
         result &= String.Format(" = {0}", (surface.Area / (0.5 * surface.Perimeter)).ToString("N2"))
 
-        Dim z = Applications.SimpleLocalization.L("The surface is {0}m deep in the ground", "Η επιφάνεια βρίσκεται σε βάθος {0}m στο έδαφος", language)
+        Dim z = TSystem.SimpleLocalization.L("The surface is {0}m deep in the ground", "Η επιφάνεια βρίσκεται σε βάθος {0}m στο έδαφος", language)
         z = z.Replace("{0}", surface.DepthZ.ToString("N2"))
 
-        Dim tableExplanation = Applications.SimpleLocalization.L("Selected Uequiv table: ", "Επιλεγόμενος πίνακας Uequiv: ", language) & table.Title
+        Dim tableExplanation = TSystem.SimpleLocalization.L("Selected Uequiv table: ", "Επιλεγόμενος πίνακας Uequiv: ", language) & table.Title
 
         ' The table is the shared instance from UEquivTables. Its interpolation and Explanation
         ' are overwritten by the next call for any surface that selects the same table.
@@ -746,7 +746,7 @@ Public Class EN12831
 
         'z
         printValue("n1")
-        Dim z_Label = Applications.SimpleLocalization.L("Depth of the top edge of the element below ground level", "Ανώτατο βάθος έδρασης", language)
+        Dim z_Label = TSystem.SimpleLocalization.L("Depth of the top edge of the element below ground level", "Ανώτατο βάθος έδρασης", language)
         printValue("c2")
         sb_as.AppendLine($"z ({z_Label}) = {Math.Abs(surface.DepthZ).ToString("N2")} m")
         printValue("n2")

@@ -22,6 +22,7 @@ Imports VelmeMex.TSystem
 Imports VelmeMex.TSystem.IO
 Imports VelmeMex.Undo
 Imports VelmeMex.WeatherFiles
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Partial Public Class HeatingProject
     Inherits VelmeMex.Projects.Project

@@ -12,6 +12,7 @@ Imports VelmeMex.Projects
 Imports VelmeMex.Tests
 Imports VelmeMex.TSystem
 Imports VectorDraw.Professional.vdObjects
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 <TestClass()>
 Public Class Reports

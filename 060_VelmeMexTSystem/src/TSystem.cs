@@ -616,9 +616,22 @@ namespace VelmeMex.TSystem
                 return new ShellExecuteResult() { ExitCode = 0 };
         }
     }
+    public class SimpleLocalization
+    {
+        public static string L(string englishText, string greekText, string language) => Localize(englishText, greekText, language);
+        /// <summary>
+        /// The comparison ignores case, and any language other than "greek" falls back to English.
+        /// A null language throws.
+        /// </summary>
+        public static string Localize(string englishText, string greekText, string language) => language.ToLowerInvariant() == "greek" ? greekText : englishText;
+    }
 }
 namespace VelmeMex.Applications
 {
+    /// <summary>
+    /// TSystem.SimpleLocalization with the running program's language: the parts that name it
+    /// here call L without a language.
+    /// </summary>
     public class SimpleLocalization
     {
         /// <summary>
@@ -628,11 +641,7 @@ namespace VelmeMex.Applications
         public static string L(string englishText, string greekText, string language = null) => Localize(englishText, greekText, language ?? Language);
         /// <summary>The English or the Greek one of two values of any type, by the language as L chooses.</summary>
         public static T L<T>(T englishValue, T greekValue) => (Language ?? "").ToLowerInvariant() == "greek" ? greekValue : englishValue;
-        /// <summary>
-        /// The comparison ignores case, and any language other than "greek" falls back to English.
-        /// A null language throws.
-        /// </summary>
-        public static string Localize(string englishText, string greekText, string language) => language.ToLowerInvariant() == "greek" ? greekText : englishText;
+        public static string Localize(string englishText, string greekText, string language) => TSystem.SimpleLocalization.Localize(englishText, greekText, language);
     }
 }
 namespace VelmeMex.TSystem

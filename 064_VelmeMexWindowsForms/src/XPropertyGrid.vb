@@ -479,7 +479,7 @@ Public Class XPropertyGrid
         If vrg Is Nothing OrElse vrg.Status <> ValidationResultStatus.Fail Then
             Return String.Empty
         Else
-            Return $"{VelmeMex.Applications.SimpleLocalization.L("ERRORS", "ΛΑΘΗ", _Language)}: {vrg.MessageFail})"
+            Return $"{TSystem.SimpleLocalization.L("ERRORS", "ΛΑΘΗ", _Language)}: {vrg.MessageFail})"
         End If
     End Function
 
@@ -739,9 +739,9 @@ Public Class XPropertyGrid
 
         Dim resources = GetResources(s1)
 
-        Dim obj As String = VelmeMex.Applications.SimpleLocalization.L("object", "αντικ.", _Language)
-        Dim objs As String = VelmeMex.Applications.SimpleLocalization.L("objects", "αντικ.", _Language)
-        Dim type As String = VelmeMex.Applications.SimpleLocalization.L("of type", "τύπου", _Language)
+        Dim obj As String = TSystem.SimpleLocalization.L("object", "αντικ.", _Language)
+        Dim objs As String = TSystem.SimpleLocalization.L("objects", "αντικ.", _Language)
+        Dim type As String = TSystem.SimpleLocalization.L("of type", "τύπου", _Language)
         Dim typeName As String = GetResource_MarkMissing(resources, {"ObjectName", $"Type_{s1.GetType().Name}"})
         If String.IsNullOrWhiteSpace(typeName) Then typeName = s1.GetType.Name
         Dim typeNameOverride = LocalizedNamesAttribute.GetTypeName(s1.GetType(), _Language)

@@ -14,6 +14,7 @@ Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.Geometry
 Imports VelmeMex.Architectural.Tests
 Imports VelmeMex.Applications
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Elements
 Partial Public Class Building

@@ -4,6 +4,7 @@ Imports VelmeMex.Models
 Imports VelmeMex.Applications
 Imports VelmeMex.Reflection
 Imports VelmeMex.TSystem
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Elements
     ''' <summary>

@@ -18,6 +18,7 @@ Imports VelmeMex.Units
 Imports System.Linq
 Imports System.Math
 Imports System.Windows.Forms
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Elements
 ''' <summary>

@@ -1,3 +1,4 @@
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 #Region " Usings "
 
 Imports VelmeMex.Undo

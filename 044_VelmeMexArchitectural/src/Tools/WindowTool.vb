@@ -21,6 +21,7 @@ Imports VelmeMex.Applications
 Imports VelmeMex.TSystem
 Imports VelmeMex.WindowsForms.PropertiesGrid
 Imports VelmeMex.Architectural.UndoCommands
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Tools
     Public NotInheritable Class WindowTool

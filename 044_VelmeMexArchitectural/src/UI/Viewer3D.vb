@@ -37,6 +37,7 @@ Imports VelmeMex.WindowsForms
 Imports VelmeMex.TSystem
 Imports VectorDraw.Professional.Control
 Imports VectorDraw.Render
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 
 Namespace UI

@@ -7,6 +7,7 @@ Imports VelmeMex.DataTypes
 Imports VelmeMex.Applications
 Imports VelmeMex.Models
 Imports Application = VelmeMex.Applications.Application
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Drawings
 #Region "Modifications"

@@ -1,5 +1,6 @@
 Imports VelmeMex.Applications, VelmeMex.DataTypes, VelmeMex.Localization, VelmeMex.TSystem, VelmeMex.Math, VelmeMex.Reflection, VelmeMex.FileSystem, VelmeMex.Serialization, VelmeMex.StringFunctions
 Imports VelmeMex.Math.Util, VelmeMex.TSystem.ComponentModel
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Elements
 ''' <summary>

@@ -18,6 +18,7 @@ Imports VelmeMex.Physics.CE
 Imports VelmeMex.TSystem
 Imports VelmeMex.Data
 Imports VelmeMex.Electrical.Products
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Elements
 

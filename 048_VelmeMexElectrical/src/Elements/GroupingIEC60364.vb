@@ -11,6 +11,7 @@ Imports VelmeMex.Units.ElectricCurrent
 Imports VelmeMex.Units.Temperature
 Imports VelmeMex.Reflection
 Imports VelmeMex.FileSystem
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Elements
 Partial Public Class GroupingIEC60364

@@ -15,6 +15,7 @@ Imports VelmeMex.TSystem
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.Undo
 Imports VDrawBaseControl
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Reporting
 ''' <summary>

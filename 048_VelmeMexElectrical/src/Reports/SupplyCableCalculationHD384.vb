@@ -5,6 +5,7 @@ Imports VelmeMex.Electrical.UI
 Imports VelmeMex.Localization
 Imports VelmeMex.Reports
 Imports VelmeMex.TSystem
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Reports
     Public Class SupplyCableCalculationHD384

@@ -4,6 +4,7 @@ Imports VelmeMex.TSystem
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.Localization
 Imports VelmeMex.Documents
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Reports
 

@@ -19,6 +19,7 @@ Imports VelmeMex.Products
 Imports VelmeMex.Drawings
 Imports VelmeMex.Applications
 Imports VelmeMex.WindowsForms
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Elements
 Public Class BufferTank

@@ -16,6 +16,7 @@ Imports VelmeMex.Piping.Elements
 Imports VelmeMex.Applications
 Imports VelmeMex.Drawings
 Imports VelmeMex.Heating.Drawings
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Sketches
 

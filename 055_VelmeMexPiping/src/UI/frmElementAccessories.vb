@@ -26,6 +26,7 @@ Imports VectorDraw.Professional.Components
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdPrimaries
 Imports VectorDraw.Render
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace UI
 ''' <summary>

@@ -7,6 +7,7 @@ Imports VelmeMex.TSystem
 Imports VelmeMex.Undo
 Imports VelmeMex.WindowsForms
 Imports VelmeMex.WindowsForms.Infragistics.Grids
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace UI
 Public Class frmProjectPipesTagSettings

@@ -13,6 +13,7 @@ Imports VelmeMex.Export.Report
 Imports System.Collections.Generic
 Imports VectorDraw.Generics
 Imports VelmeMex.TSystem
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace UI
 Public Class frmSelectLibProducts

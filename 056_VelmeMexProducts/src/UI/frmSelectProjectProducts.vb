@@ -11,6 +11,7 @@ Imports Infragistics.Win
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.DataTypes
 Imports VelmeMex.Documents.UI
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace UI
 Public Class frmSelectProjectProducts

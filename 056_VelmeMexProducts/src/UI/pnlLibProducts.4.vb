@@ -20,6 +20,7 @@ Imports VelmeMex.Undo
 Imports VelmeMex.Units
 Imports VelmeMex.WindowsForms
 Imports VelmeMex.WindowsForms.Toolsets
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace UI
 	Partial Public Class pnlLibProducts

@@ -17,6 +17,7 @@ Imports VelmeMex.TSystem
 Imports VelmeMex.Localization.WindowsForms
 Imports VDrawBaseControl
 Imports vdControls
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Tools.ThermalBridges
     ''' <summary>   

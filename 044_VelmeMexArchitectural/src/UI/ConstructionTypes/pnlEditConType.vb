@@ -21,6 +21,7 @@ Imports VectorDraw.Render
 Imports VectorDraw.Professional.vdObjects
 Imports VectorDraw.Professional.vdFigures
 Imports Infragistics.Win.UltraWinGrid.ExcelExport
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace UI.ConstructionTypes
 Public Class pnlEditConType

@@ -21,6 +21,7 @@ Imports VelmeMex.Licensing
 Imports VelmeMex.TSystem
 Imports VelmeMex.TSystem.ComponentModel
 Imports VelmeMex.Electrical.Installations
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Installations.UI
 Partial Public Class pnlProjectOutputYDE

@@ -26,6 +26,7 @@ Imports VelmeMex.Applications
 Imports VelmeMex.Serialization
 Imports VelmeMex.WindowsForms.Infragistics
 Imports VelmeMex.WindowsForms.Infragistics.Grids
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 
 Namespace Products.UI
 Partial Public Class pnlAirDiffuserModelSpecific

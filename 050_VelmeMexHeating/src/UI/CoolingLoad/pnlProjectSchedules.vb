@@ -21,6 +21,7 @@ Imports Infragistics.Win.UltraWinGrid
 Imports VectorDraw.Professional.Control
 Imports VectorDraw.Render
 Imports System.Drawing.Color
+Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
 Namespace UI.CoolingLoad
 Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet, IRaisesGenericEvent, IDataChanger, IReceivesActions, IHasHelp
 
