@@ -201,6 +201,7 @@ Public Class Units
 					o.Add(404, "lit/min")
 					o.Add(402, "lit/s")
 					o.Add(403, "gpm")
+					o.Add(406, "kg/s")
 					o.Add(1101, "kg")
 					o.Add(1102, "lbs")
 					o.Add(1201, "kg/m²")
@@ -1495,7 +1496,8 @@ Public Class Units
 		End Function
 
 		''' <summary>
-		''' The base is m³/h: 1 l/s = 3.6, 500 l/h = 0.5, and 1 gpm ≈ 0.2267.
+		''' The base is m³/h: 1 l/s = 3.6, 500 l/h = 0.5, and 1 gpm ≈ 0.2267. Water is taken at 1 kg a litre,
+		''' so 1 kg/s = 3.6.
 		''' </summary>
 		Public Shared Function ConvertWaterFlowRate(ByVal nValue As Double, ByVal FromUnit As Integer, ByVal ToUnit As Integer) As Double
 			Dim baseValue As Double = 0
@@ -1511,6 +1513,8 @@ Public Class Units
 					baseValue = nValue * 3.6
 				Case WaterFlowRate.m3_per_hour
 					baseValue = nValue
+				Case WaterFlowRate.kg_per_s
+					baseValue = nValue * 3.6
 			End Select
 			Select Case ToUnit
 				Case WaterFlowRate.gpm
@@ -1523,6 +1527,8 @@ Public Class Units
 					result = baseValue / 3.6
 				Case WaterFlowRate.m3_per_hour
 					result = baseValue
+				Case WaterFlowRate.kg_per_s
+					result = baseValue / 3.6
 			End Select
 			Return result
 		End Function
@@ -2031,6 +2037,8 @@ Public Class Units
 		gpm
 		liters_per_minute
 		liters_per_hour
+		''' <summary>Kilograms of water per second (1 kg/s = 1 l/s).</summary>
+		kg_per_s = Categories.WaterFlowRate + 6
 		''' <summary>Cubic metres per hour (as m3_per_hour).</summary>
 		m3_h = m3_per_hour
 	End Enum
@@ -3937,4 +3945,21 @@ Public Class Units
 		End Get
 	End Property
 
+End Class
+
+''' <summary>
+''' Units under the names another program of the family gives them: each enum holds units of the
+''' Units category it stands for (PressureDrop: WaterPressureDrop, FlowRate: WaterFlowRate), with
+''' the same codes.
+''' </summary>
+Public Class UnitsTypes
+	Public Enum PressureDrop
+		mBar = Units.WaterPressureDrop.mbar
+	End Enum
+	Public Enum FlowRate
+		kg_s = Units.WaterFlowRate.kg_per_s
+	End Enum
+	Public Enum WeightPerLength
+		kg_m = Units.WeightPerLength.kg_per_m
+	End Enum
 End Class

@@ -269,7 +269,7 @@ Namespace Tools
 
 
             ' The concrete percentage button is added only when the running application is UIS.
-            If Application.Current.Name = "UIS" Then
+            If Application.Current.Id = ApplicationType.UIS Then
                 Dim btnSelectConcretePercentage As New Button("WallSelectConcretePercentage", GetConcretePercentageButtonText, "Εμφανίζει τη φόρμα επιλογής ποσοστού φέροντος οργανισμού", "energy\concretepercentage_32.png", "energy\concretepercentage_32.png", , , True)
                 btnSelectConcretePercentage.IsFirstInGroup = True
                 groupWall.AddTool(btnSelectConcretePercentage)

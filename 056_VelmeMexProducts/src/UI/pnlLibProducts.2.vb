@@ -350,13 +350,11 @@ Partial Public Class pnlLibProducts
 
         ' These three units are overridden on every reload, so they replace whatever the container
         ' supplied.
-        ' (Out of the build: the override is for a program that is not part of this code, whose
-        ' application id and units (ApplicationType, UnitsTypes) no part defines.)
-        'If Application.Current.Id = VelmeMex.DataTypes.ApplicationType.Application.Belvodor Then
-        '    _units.Unit_WaterPressureDrop = UnitsTypes.PressureDrop.mBar
-        '    _units.Unit_WaterFlowRate = UnitsTypes.FlowRate.kg_s
-        '    _units.Unit_WeightPerLengh = UnitsTypes.WeightPerLength.kg_m
-        'End If
+        If Application.Current.Id = VelmeMex.DataTypes.ApplicationType.Application.Belvodor Then
+            _units.Unit_WaterPressureDrop = UnitsTypes.PressureDrop.mBar
+            _units.Unit_WaterFlowRate = UnitsTypes.FlowRate.kg_s
+            _units.Unit_WeightPerLengh = UnitsTypes.WeightPerLength.kg_m
+        End If
 
         ' Libraries load only once in normal mode. SelectTable mode reloads them on every call.
         If Not _librariesLoaded Or PanelMode = Mode.SelectTable Then
