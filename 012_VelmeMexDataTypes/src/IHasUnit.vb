@@ -9,4 +9,6 @@ Public Interface IHasUnit
 	Property ViewUnit As Integer
 	' Unit Text with brackets (e.g. "[mm]") if inBrackets=true. Returns the text of the ViewUnit with preceeding blank if ViewUnit<>0
 	ReadOnly Property UnitText(Optional inBrackets As Boolean = False, Optional ViewUnit As Boolean = True) As String
+	' The text of a tree node that shows the value: the name, the value in the ViewUnit and its unit text
+	ReadOnly Property TreeNodeLabel(Name As String) As String
 End Interface

@@ -113,6 +113,14 @@ Public Class Point
             Return s
         End Get
     End Property
+    ''' <summary>
+    ''' The tree-node text under a given name, as TreeNodeLabel.
+    ''' </summary>
+    Private ReadOnly Property IHasUnit_TreeNodeLabel(Name As String) As String Implements IHasUnit.TreeNodeLabel
+        Get
+            Return TreeNodeLabel(Name)
+        End Get
+    End Property
 
     Private Shared Function IsNumeric(exp As String) As Boolean
         Dim d As Double

@@ -202,7 +202,7 @@ Namespace DataTypes
         ''' <summary>
         ''' Used for treeview node setting
         ''' </summary>
-        Public ReadOnly Property TreeNodeLabel(ByVal Name As String) As String
+        Public ReadOnly Property TreeNodeLabel(ByVal Name As String) As String Implements IHasUnit.TreeNodeLabel
             Get
                 Dim defaultUnit As String = String.Format("[{0}]", Units.UnitConverter.GetUnitDescription(Unit, False))
                 Dim viewUnitText As String = String.Format("[{0}]", Units.UnitConverter.GetUnitDescription(ViewUnit, False))
@@ -282,6 +282,16 @@ Namespace DataTypes
                 Dim selectedUnit As Integer = CInt(IIf(lViewUnit, ViewUnit, Unit))
                 If selectedUnit = -1 Then Return ""
                 Return Units.UnitConverter.GetUnitDescription(selectedUnit, inBrackets)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Used for treeview node setting: the name and the values, which the list keeps in the
+        ''' view unit, for example "Lengths=2; 3.5 [m]".
+        ''' </summary>
+        Public ReadOnly Property TreeNodeLabel(ByVal Name As String) As String Implements IHasUnit.TreeNodeLabel
+            Get
+                Return String.Format("{0}={1} [{2}]", Name, String.Join("; ", _Values.Select(Function(v) v.ToString(SchemaInfo.Format))), Units.UnitConverter.GetUnitDescription(ViewUnit, False))
             End Get
         End Property
 
