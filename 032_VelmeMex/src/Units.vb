@@ -154,6 +154,7 @@ Public Class Units
 					o.Add(103, "Btu/h")
 					o.Add(102, "kcal/h")
 					o.Add(104, "kW/m²")
+					o.Add(105, "kW")
 					o.Add(706, "mmWS")
 					o.Add(701, "mWS")
 					o.Add(703, "bar")
