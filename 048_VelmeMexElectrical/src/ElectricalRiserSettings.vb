@@ -81,12 +81,12 @@ Public Class ElectricalRiserSettings
     ''' Default layer colours. The properties read and write them as System.Drawing.Color
     ''' through SystemColor.
     ''' </summary>
-    Private _Layer_Somata_Color As New VelmeMex.DataTypes.TColor(Drawing.Color.DarkGray, True, , , "Cat_LayersColors")
-    Private _Layer_Epipeda_Color As New VelmeMex.DataTypes.TColor(Drawing.Color.Magenta, True, , , "Cat_LayersColors")
-    Private _Layer_Supply_Line_Color As New VelmeMex.DataTypes.TColor(Drawing.Color.Red, True, , , "Cat_LayersColors")
-    Private _Layer_Return_Line_Color As New VelmeMex.DataTypes.TColor(Drawing.Color.Blue, True, , , "Cat_LayersColors")
-    Private _Layer_Valves_Color As New VelmeMex.DataTypes.TColor(Drawing.Color.Green, True, , , "Cat_LayersColors")
-    Private _Layer_Text_Color As New VelmeMex.DataTypes.TColor(Drawing.Color.Black, True, , , "Cat_LayersColors")
+    Private _Layer_Somata_Color As New VelmeMex.DataTypes.TColor(System.Drawing.Color.DarkGray, True, , , "Cat_LayersColors")
+    Private _Layer_Epipeda_Color As New VelmeMex.DataTypes.TColor(System.Drawing.Color.Magenta, True, , , "Cat_LayersColors")
+    Private _Layer_Supply_Line_Color As New VelmeMex.DataTypes.TColor(System.Drawing.Color.Red, True, , , "Cat_LayersColors")
+    Private _Layer_Return_Line_Color As New VelmeMex.DataTypes.TColor(System.Drawing.Color.Blue, True, , , "Cat_LayersColors")
+    Private _Layer_Valves_Color As New VelmeMex.DataTypes.TColor(System.Drawing.Color.Green, True, , , "Cat_LayersColors")
+    Private _Layer_Text_Color As New VelmeMex.DataTypes.TColor(System.Drawing.Color.Black, True, , , "Cat_LayersColors")
 
     Public Property AddPageBorder As Boolean
         Get

@@ -111,12 +111,12 @@ Imports VectorDraw.Professional
         '   Drawing
         Dim document = New VectorDraw.Professional.Components.vdDocumentComponent().Document
 
-        Assert.AreEqual(Drawing.Color.FromArgb(255, 255, 0, 0), p1.Color)
+        Assert.AreEqual(System.Drawing.Color.FromArgb(255, 255, 0, 0), p1.Color)
 
         '       2D sketch
         Dim figures = p1.GetSketch(document, False, Sketcher2D.SketchType.Normal, Nothing).Figures
         ' Every 2D figure takes the pipe's color, which is red for supply.
-        Assert.IsTrue(figures.All(Function(f) f.PenColor.SystemColor = Drawing.Color.FromArgb(255, 255, 0, 0)))
+        Assert.IsTrue(figures.All(Function(f) f.PenColor.SystemColor = System.Drawing.Color.FromArgb(255, 255, 0, 0)))
 
         '       3D sketch
         Dim figures3D = p1.GetSketch3D(document, False).Figures
@@ -135,11 +135,11 @@ Imports VectorDraw.Professional
         ' Return runs top to bottom, so its polyline starts at 5.967 and its vertex rings come in
         ' reverse order.
         Assert.AreEqual("P2: HeatingWaterReturn from P2.Top to P2.Bottom (0.025, 0.000, 6.000), (0.025, 0.000, -0.500)", p2.DebugStringN3)
-        Assert.AreEqual(Drawing.Color.FromArgb(255, 0, 0, 255), p2.Color)
+        Assert.AreEqual(System.Drawing.Color.FromArgb(255, 0, 0, 255), p2.Color)
 
         '       2D sketch
         Dim figures2 = p2.GetSketch(document, False, Sketcher2D.SketchType.Normal, Nothing).Figures
-        Assert.IsTrue(figures2.All(Function(f) f.PenColor.SystemColor = Drawing.Color.FromArgb(255, 0, 0, 255)))
+        Assert.IsTrue(figures2.All(Function(f) f.PenColor.SystemColor = System.Drawing.Color.FromArgb(255, 0, 0, 255)))
 
         polyline = p2.GetFinalPolyline3D(True, True).DebugStringN3
         Assert.AreEqual("(0.025, 0.000, 5.967), (0.025, 0.000, -0.500)", polyline)

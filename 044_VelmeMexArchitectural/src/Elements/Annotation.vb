@@ -351,7 +351,7 @@ Namespace Elements
             _BoundingBox = New Box(Polyline)
         End Sub
 
-        Public Overrides Function GetOutline(Document As VectorDraw.Professional.vdObjects.vdDocument, color As Drawing.Color, mouseDownPoint As aPoint) As Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Public Overrides Function GetOutline(Document As VectorDraw.Professional.vdObjects.vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Dim l As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure) From {
                 Polyline.ToVdPolyline(Document, color)
             }
@@ -367,7 +367,7 @@ Namespace Elements
             ' still drawn.
             UpdateGeometry()
             Dim PolyLineColor = Me.BorderColor
-            If sketchType = Sketches.Sketcher2D.SketchType.Pale Then PolyLineColor = Drawing.Color.LightGray
+            If sketchType = Sketches.Sketcher2D.SketchType.Pale Then PolyLineColor = System.Drawing.Color.LightGray
             Dim v As VectorDraw.Professional.vdFigures.vdPolyline
             v = Polyline.ToVdPolyline(Document, PolyLineColor)
             Dim corners As New List(Of Point)
@@ -395,7 +395,7 @@ Namespace Elements
                 ' Pale sketches replace the fill with a nearly transparent light grey.
                 If sketchType = Sketches.Sketcher2D.SketchType.Pale Then
                     v.HatchProperties.FillColor.AlphaBlending = 10
-                    v.HatchProperties.FillColor.SystemColor = Drawing.Color.LightGray
+                    v.HatchProperties.FillColor.SystemColor = System.Drawing.Color.LightGray
                 End If
             End If
             Result.Figures.Add(v)
@@ -452,7 +452,7 @@ Namespace Elements
             If sketchType = Sketches.Sketcher2D.SketchType.Normal Then
                 txtstr.PenColor.SystemColor = Me.TextColor
             Else
-                txtstr.PenColor.SystemColor = Drawing.Color.LightGray
+                txtstr.PenColor.SystemColor = System.Drawing.Color.LightGray
             End If
             ' The box width limits the text width, so lines wrap inside the callout.
             txtstr.BoxWidth = Me.Width - boundaryoffset

@@ -93,7 +93,7 @@ Namespace Sketches
                 p.Flag = VdConstPlineFlag.vdPLINE_CLOSED
                 p.HatchProperties = New vdHatchProperties
                 p.HatchProperties.FillMode = VdConstFill.VdFillModeSolid
-                p.PenColor.SystemColor = Drawing.Color.Gray
+                p.PenColor.SystemColor = System.Drawing.Color.Gray
                 l.Add(p)
 
                 ' The letter sits one drawing unit past the tip whatever TextHeight is. Example:
@@ -116,7 +116,7 @@ Namespace Sketches
                 t.TextString = text
                 t.InsertionPoint = dp
                 t.Height = TextHeight
-                t.PenColor.SystemColor = Drawing.Color.Gray
+                t.PenColor.SystemColor = System.Drawing.Color.Gray
                 t.HorJustify = VdConstHorJust.VdTextHCenter
                 t.VerJustify = VdConstVerJust.VdTextVCenter
                 t.Invalidate()
@@ -131,7 +131,7 @@ Namespace Sketches
         ''' Small labelled dot: a filled circle of radius 0.03, with 0.1-high text centred 0.1 below
         ''' the point, both in the given colour.
         ''' </summary>
-        Private Shared Function MarkPoint(d As VectorDraw.Professional.vdObjects.vdDocument, p As gPoint, Text As String, Color As Drawing.Color) As List(Of vdFigure)
+        Private Shared Function MarkPoint(d As VectorDraw.Professional.vdObjects.vdDocument, p As gPoint, Text As String, Color As System.Drawing.Color) As List(Of vdFigure)
 
             Dim l As New List(Of vdFigure)
 
@@ -203,13 +203,13 @@ Namespace Sketches
             ' Selected uses fixed greens. Otherwise the document's foreground colour is used, and
             ' half arrow 1 stays lighter in both states so the two halves read apart.
             If selected Then
-                c.PenColor.SystemColor = Drawing.Color.Green
-                halfArrow1.PenColor.SystemColor = Drawing.Color.LightGreen
-                halfArrow2.PenColor.SystemColor = Drawing.Color.Green
-                vText.PenColor.SystemColor = Drawing.Color.Green
+                c.PenColor.SystemColor = System.Drawing.Color.Green
+                halfArrow1.PenColor.SystemColor = System.Drawing.Color.LightGreen
+                halfArrow2.PenColor.SystemColor = System.Drawing.Color.Green
+                vText.PenColor.SystemColor = System.Drawing.Color.Green
             Else
                 c.PenColor.IsForGround = True
-                halfArrow1.PenColor.SystemColor = Drawing.Color.DarkGray
+                halfArrow1.PenColor.SystemColor = System.Drawing.Color.DarkGray
                 halfArrow2.PenColor.IsForGround = True
                 vText.PenColor.IsForGround = True
             End If
@@ -324,10 +324,10 @@ Namespace Sketches
                 Center, Angle, Size, language, c, halfArrow1, halfArrow2, vText, ShowAngle
             )
 
-            c.PenColor.SystemColor = Drawing.Color.Gray
-            halfArrow1.PenColor.SystemColor = Drawing.Color.Gray
-            halfArrow2.PenColor.SystemColor = Drawing.Color.LightGray
-            vText.PenColor.SystemColor = Drawing.Color.Gray
+            c.PenColor.SystemColor = System.Drawing.Color.Gray
+            halfArrow1.PenColor.SystemColor = System.Drawing.Color.Gray
+            halfArrow2.PenColor.SystemColor = System.Drawing.Color.LightGray
+            vText.PenColor.SystemColor = System.Drawing.Color.Gray
 
             Dim l As New List(Of vdFigure)
 
@@ -368,7 +368,7 @@ Namespace Sketches
         Public Shared Sub MarkCircleAsSelected(c As vdCircle)
             c.HatchProperties = New vdHatchProperties
             c.HatchProperties.FillMode = VdConstFill.VdFillModeSolid
-            c.HatchProperties.FillColor.SystemColor = Drawing.Color.LightGreen
+            c.HatchProperties.FillColor.SystemColor = System.Drawing.Color.LightGreen
             c.HatchProperties.FillColor.AlphaBlending = 150
             c.Label = "098"
         End Sub
@@ -381,7 +381,7 @@ Namespace Sketches
             p.Flag = VdConstPlineFlag.vdPLINE_CLOSED
             p.HatchProperties = New vdHatchProperties
             p.HatchProperties.FillMode = VdConstFill.VdFillModeSolid
-            p.HatchProperties.FillColor.SystemColor = Drawing.Color.LightGreen
+            p.HatchProperties.FillColor.SystemColor = System.Drawing.Color.LightGreen
             p.HatchProperties.FillColor.AlphaBlending = 150
             p.Label = "098"
         End Sub
@@ -390,7 +390,7 @@ Namespace Sketches
         ''' Line from Box1's outline to Box2's outline along the centre-to-centre direction, with a
         ''' dot at each end, all labelled "018".
         ''' </summary>
-        Public Shared Function GetConnectionLineFigs(ByVal doc As vdDocument, ByVal Box1 As Box, ByVal Box2 As Box, ByVal color As Drawing.Color) As List(Of vdFigure)
+        Public Shared Function GetConnectionLineFigs(ByVal doc As vdDocument, ByVal Box1 As Box, ByVal Box2 As Box, ByVal color As System.Drawing.Color) As List(Of vdFigure)
 
             Dim figs As New List(Of vdFigure)
 
@@ -469,18 +469,18 @@ Namespace Sketches
         ''' Example: Preview with selected True still returns red. Only Normal or other values reach
         ''' the selection test, where selected gives opaque pure green and anything else black.
         ''' </summary>
-        Public Shared Function GetProperPenColor2D(selected As Boolean, ByVal sketchType As SketchType) As Drawing.Color
+        Public Shared Function GetProperPenColor2D(selected As Boolean, ByVal sketchType As SketchType) As System.Drawing.Color
             If sketchType = Sketcher2D.SketchType.Pale Then
-                Return Drawing.Color.LightGray
+                Return System.Drawing.Color.LightGray
             ElseIf sketchType = Sketcher2D.SketchType.Preview Then
-                Return Drawing.Color.Red
+                Return System.Drawing.Color.Red
             Else
                 If selected Then
-                    Return Drawing.Color.FromArgb(0, 255, 0)
+                    Return System.Drawing.Color.FromArgb(0, 255, 0)
                 ElseIf sketchType = Sketcher2D.SketchType.Normal Then
-                    Return Drawing.Color.Black
+                    Return System.Drawing.Color.Black
                 Else
-                    Return Drawing.Color.Black
+                    Return System.Drawing.Color.Black
                 End If
             End If
         End Function
@@ -489,18 +489,18 @@ Namespace Sketches
         ''' Same precedence as the pen colour, except Preview fills white and unselected fills light
         ''' grey.
         ''' </summary>
-        Public Shared Function GetProperFillColor2D(selected As Boolean, ByVal sketchType As SketchType) As Drawing.Color
+        Public Shared Function GetProperFillColor2D(selected As Boolean, ByVal sketchType As SketchType) As System.Drawing.Color
             If sketchType = Sketcher2D.SketchType.Pale Then
-                Return Drawing.Color.LightGray
+                Return System.Drawing.Color.LightGray
             ElseIf sketchType = Sketcher2D.SketchType.Preview Then
-                Return Drawing.Color.White
+                Return System.Drawing.Color.White
             Else
                 If selected Then
-                    Return Drawing.Color.FromArgb(0, 255, 0)
+                    Return System.Drawing.Color.FromArgb(0, 255, 0)
                 ElseIf sketchType = Sketcher2D.SketchType.Normal Then
-                    Return Drawing.Color.LightGray
+                    Return System.Drawing.Color.LightGray
                 Else
-                    Return Drawing.Color.LightGray
+                    Return System.Drawing.Color.LightGray
                 End If
             End If
         End Function

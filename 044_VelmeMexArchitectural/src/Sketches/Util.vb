@@ -13,7 +13,7 @@ Namespace Sketches
         ''' layer's; the foreground colour is kept unless a colour other than Nothing (Color.Empty)
         ''' is passed.
         ''' </summary>
-        Public Shared Function GetTagFigures(document As vdDocument, tagText As String, tagTextheight As Double, tagPoint As Point, Optional tagTextAngle As Double = 0, Optional color As Drawing.Color = Nothing, Optional horJustify As VdConstHorJust = VdConstHorJust.VdTextHCenter, Optional verJustify As VdConstVerJust = VdConstVerJust.VdTextVBaseline) As System.Collections.Generic.IEnumerable(Of vdFigure)
+        Public Shared Function GetTagFigures(document As vdDocument, tagText As String, tagTextheight As Double, tagPoint As Point, Optional tagTextAngle As Double = 0, Optional color As System.Drawing.Color = Nothing, Optional horJustify As VdConstHorJust = VdConstHorJust.VdTextHCenter, Optional verJustify As VdConstVerJust = VdConstVerJust.VdTextVBaseline) As System.Collections.Generic.IEnumerable(Of vdFigure)
 
             Dim t As New vdText
             t.SetUnRegisterDocument(document)
@@ -40,7 +40,7 @@ Namespace Sketches
         ''' Face figures between rectangles centred on the origin. Example: Length 1 gives 0.95 and
         ''' 1.0 at the base, and 0.98 and 0.93 at Height.
         ''' </summary>
-        Public Shared Function GetBoxFigures(document As vdDocument, Length As Double, Depth As Double, Height As Double, pcolor As Drawing.Color) As System.Collections.Generic.IEnumerable(Of vdFigure)
+        Public Shared Function GetBoxFigures(document As vdDocument, Length As Double, Depth As Double, Height As Double, pcolor As System.Drawing.Color) As System.Collections.Generic.IEnumerable(Of vdFigure)
 
             Dim cp As Point = Point.Zero
             Dim origBox As Polyline = New Rectangle(Length - 0.05, Depth - 0.05, cp, 0).ToPolyline()

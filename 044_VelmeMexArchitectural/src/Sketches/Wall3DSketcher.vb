@@ -28,7 +28,7 @@ Namespace Sketches
 
 #Region " Friend Methods "
 
-        Friend Function GetWall3DPolyface(color As Drawing.Color) As vdPolyface
+        Friend Function GetWall3DPolyface(color As System.Drawing.Color) As vdPolyface
             Dim p3d As New vdPolyface(document)
             p3d.PenColor.SystemColor = color
 

@@ -663,7 +663,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
         End If
 
         ' An unset Color parameter falls back to red.
-        If color = Nothing Then color = Drawing.Color.Red
+        If color = Nothing Then color = System.Drawing.Color.Red
         ' The preview is built with the closed flag set.
         Dim pline As Vdraw.vdFigures.vdPolyline = geomPolyline.ToVdPolyline(document, color, LineWeight, Polyline.ClosedFlagArgument.Closed)
         If fillet > 0 Then pline.FilletRadius(fillet)

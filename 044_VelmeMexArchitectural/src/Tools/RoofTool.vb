@@ -522,7 +522,7 @@ Public Class RoofTool
         End Get
     End Property
 
-    Friend ReadOnly Property Color As Drawing.Color
+    Friend ReadOnly Property Color As System.Drawing.Color
         Get
             Return _toolset.Color
         End Get

@@ -387,7 +387,7 @@ Public Class Animator
         ' The reduced polyline is shown until the full length is reached, then the complete
         ' outline.
         If DrawnLength < TotalLength Then
-            Dim SnippetFigs As List(Of vdFigure) = door.FullPolyline.GetReduced(DrawnLength, d, Drawing.Color.Black)
+            Dim SnippetFigs As List(Of vdFigure) = door.FullPolyline.GetReduced(DrawnLength, d, System.Drawing.Color.Black)
             Figures2D.AddRange(SnippetFigs)
         Else
             Figures2D.Add(door.FullPolyline.ToVdPolyline(d, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
@@ -405,7 +405,7 @@ Public Class Animator
         Dim Figs As New List(Of vdFigure)
         Dim ReducedLines As List(Of Geometry.Line) = Geometry.Line.GetReducedLines(w.Lines2D, DrawnLinesLength)
         For Each l In ReducedLines
-            Figs.Add(l.ToVdline(Document, Drawing.Color.Black, VdConstLineWeight.LW_0, Nothing, "", Nothing))
+            Figs.Add(l.ToVdline(Document, System.Drawing.Color.Black, VdConstLineWeight.LW_0, Nothing, "", Nothing))
         Next
         Return Figs
     End Function

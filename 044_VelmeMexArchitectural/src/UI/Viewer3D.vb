@@ -877,7 +877,7 @@ Namespace UI
                 Exit Sub
             End If
 
-            Dim location As Drawing.Point = New Drawing.Point(CInt(pt.x), CInt(pt.y))
+            Dim location As System.Drawing.Point = New System.Drawing.Point(CInt(pt.x), CInt(pt.y))
             Dim vdFig As vdFigure
 
             ' The pick tolerance is the renderer's pick size, and figures on locked layers can
@@ -1219,10 +1219,10 @@ Namespace UI
 
             '' Mouse tooltip like the vdraw2d viewer, property: 'ShowToolTips'
             Document.ToolTipDispProps.FrameColor = Color.Black
-            Document.ToolTipDispProps.FontStyle = New Drawing.Font("Segoe UI", 8)
+            Document.ToolTipDispProps.FontStyle = New System.Drawing.Font("Segoe UI", 8)
             Document.ToolTipDispProps.BkColor = Color.LightYellow
             Document.ToolTipDispProps.TextColor = Color.Black
-            Document.ToolTipDispProps.ToolTipOffset = New Drawing.Point(20, 20)
+            Document.ToolTipDispProps.ToolTipOffset = New System.Drawing.Point(20, 20)
             Document.ToolTipDispProps.ToolTipAligment = StringAlignment.Far
             '' end of Mouse tooltip
 
@@ -1261,7 +1261,7 @@ Namespace UI
             End If
             Document.LensAngle = CDbl(_Building.ViewSettings.PerspectiveLensAngle)
 
-            Document.ToolTipDispProps.ToolTipAligment = Drawing.StringAlignment.Near
+            Document.ToolTipDispProps.ToolTipAligment = System.Drawing.StringAlignment.Near
             Document.ToolTipDispProps.BkColor = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.B, Color.AliceBlue.G)
             Document.ToolTipDispProps.FrameColor = Color.Blue
         End Sub
@@ -2041,7 +2041,7 @@ Namespace UI
                 ' Checked toggle buttons get an orange background so their state is visible. All
                 ' other buttons use the standard rendering.
                 If button IsNot Nothing AndAlso button.CheckOnClick AndAlso button.Checked Then
-                    Dim bounds = New Drawing.Rectangle(Drawing.Point.Empty, e.Item.Size)
+                    Dim bounds = New System.Drawing.Rectangle(System.Drawing.Point.Empty, e.Item.Size)
                     e.Graphics.FillRectangle(Brushes.Orange, bounds)
                 Else
                     MyBase.OnRenderButtonBackground(e)

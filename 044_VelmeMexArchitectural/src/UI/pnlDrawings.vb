@@ -45,7 +45,7 @@ Public Class pnlDrawings
         For Each pair In documents
             If pair.Value Is Nothing Then Continue For
             Dim name = UniqueName(folder, If(String.IsNullOrWhiteSpace(pair.Key), "Drawing", pair.Key))
-            Dim drawing As New DrawingsFolder.Drawing(name)
+            Dim drawing As New Drawing(name)
             drawing.Document = pair.Value
             folder.Drawings.Add(drawing)
         Next

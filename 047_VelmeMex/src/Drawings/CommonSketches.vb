@@ -88,7 +88,7 @@ Public Class CommonSketches
         Return res
     End Function
 
-    Public Shared Function GetFlowTrianglesFigures(doc As vdDocument, Pline As Polyline, color As Drawing.Color, Optional size As Double = 0.03, Optional minSegLength As Double = 0) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+    Public Shared Function GetFlowTrianglesFigures(doc As vdDocument, Pline As Polyline, color As System.Drawing.Color, Optional size As Double = 0.03, Optional minSegLength As Double = 0) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         Dim res = New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         For Each pseg As Polyline.PolySegment In Pline.PolySegments
             ' A minSegLength of zero or less disables the filter. A segment exactly minSegLength
@@ -953,7 +953,7 @@ Public Class CommonSketches
                 End If
                 Exit Select
             Case KapakiaStyles.HatchedPolylines, KapakiaStyles.ShadedLines_BlackFill
-                Dim fill As System.Drawing.Color = If(KapakiaStyle = KapakiaStyles.ShadedLines_BlackFill, Drawing.Color.Black, Drawing.Color.White)
+                Dim fill As System.Drawing.Color = If(KapakiaStyle = KapakiaStyles.ShadedLines_BlackFill, System.Drawing.Color.Black, System.Drawing.Color.White)
                 Dim pl1 As VectorDraw.Professional.vdFigures.vdPolyline = pline1.ToVdPolyline(d, BaseColor, , , fill)
                 Dim pl2 As VectorDraw.Professional.vdFigures.vdPolyline = pline1.ToVdPolyline(d, TopColor, , , fill)
                 For Each p As gPoint In pl2.VertexList
@@ -1101,7 +1101,7 @@ Public Class CommonSketches
         Dim p4 = InsertionPoint.Polar(Angle + System.Math.PI / 2, TotalHeight)
         p.Vertexes.Add(New Vertex(p4))
         p.IsClosed = True
-        Dim pl = p.ToVdPolyline(d, Drawing.Color.Black)
+        Dim pl = p.ToVdPolyline(d, System.Drawing.Color.Black)
         res.Add(pl)
 
         Return res
@@ -1112,7 +1112,7 @@ Public Class CommonSketches
         For Each p As Point In SnapPoints
             box.ExpandToInclude(p)
         Next
-        Dim pd = box.ToPolyline.ToVdPolyline(Document, Drawing.Color.White, , Polyline.ClosedFlagArgument.Closed, Drawing.Color.White)
+        Dim pd = box.ToPolyline.ToVdPolyline(Document, System.Drawing.Color.White, , Polyline.ClosedFlagArgument.Closed, System.Drawing.Color.White)
         ' The paper is lowered 0.001 so it sits just behind figures at the same Z. Indices 0–3
         ' assume the four corners of the bounding box.
         For i As Integer = 0 To 3
@@ -1267,7 +1267,7 @@ Public Class CommonSketches
         Return res
     End Function
 
-    Public Shared Function GetCone(doc As vdDocument, line As Line, bottomRadius As Double, topRadius As Double, curveResolution As Integer, color As Drawing.Color, Optional addBottom As Boolean = False, Optional addTop As Boolean = False) As List(Of vdFigure)
+    Public Shared Function GetCone(doc As vdDocument, line As Line, bottomRadius As Double, topRadius As Double, curveResolution As Integer, color As System.Drawing.Color, Optional addBottom As Boolean = False, Optional addTop As Boolean = False) As List(Of vdFigure)
         Dim bottom = GetDisk(line, bottomRadius, curveResolution, line.FromPoint)
         Dim top = GetDisk(line, topRadius, curveResolution, line.ToPoint)
         Dim res = GetFacesFromConnectingPolylines(doc, bottom, top, color)
@@ -1419,8 +1419,8 @@ Public Class CommonSketches
                 End If
                 Exit Select
             Case KapakiaStyles.HatchedPolylines
-                Dim plIn As VectorDraw.Professional.vdFigures.vdPolyline = pLine3.ToVdPolyline(doc, pColor, , , Drawing.Color.White)
-                Dim plOut As VectorDraw.Professional.vdFigures.vdPolyline = pLine2.ToVdPolyline(doc, pColor, , , Drawing.Color.White)
+                Dim plIn As VectorDraw.Professional.vdFigures.vdPolyline = pLine3.ToVdPolyline(doc, pColor, , , System.Drawing.Color.White)
+                Dim plOut As VectorDraw.Professional.vdFigures.vdPolyline = pLine2.ToVdPolyline(doc, pColor, , , System.Drawing.Color.White)
                 res.Add(plIn)
                 res.Add(plOut)
                 Exit Select
@@ -1508,12 +1508,12 @@ Public Class CommonSketches
         Dim base1 As Point = center.Polar(-System.Math.PI / 2, side / 2).Polar(System.Math.PI, side / 2)
         Dim base2 As Point = center.Polar(-System.Math.PI / 2, side / 2).Polar(0, side / 2)
         Dim p As New Polyline(True, {top, base1, base2})
-        Dim pl As VectorDraw.Professional.vdFigures.vdPolyline = p.ToVdPolyline(doc, Drawing.Color.Red, lineweight, PolyFence:=True, HatchFillColor:=Drawing.Color.LightYellow)
+        Dim pl As VectorDraw.Professional.vdFigures.vdPolyline = p.ToVdPolyline(doc, System.Drawing.Color.Red, lineweight, PolyFence:=True, HatchFillColor:=System.Drawing.Color.LightYellow)
         pl.Label = "090"
         res.Add(pl)
         Dim off As Double = side * 0.1
         Dim t As New VectorDraw.Professional.vdFigures.vdText(doc, "!", center.Polar(-System.Math.PI / 2, off).TogPoint, side * 0.7, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerCen)
-        t.PenColor.SystemColor = Drawing.Color.Red
+        t.PenColor.SystemColor = System.Drawing.Color.Red
         t.Label = "091"
         res.Add(t)
         res.ForEach(Sub(f) f.ToolTip = tooltip)
@@ -1687,16 +1687,16 @@ Public Class CommonSketches
         Select Case RenderMode
             Case ViewTypes3D.Wireframe
                 Dim MyFanCircle As New vdCircle(Document, New gPoint(0, 0), Diameter / 2)
-                MyFanCircle.PenColor.SystemColor = Drawing.Color.Gray
+                MyFanCircle.PenColor.SystemColor = System.Drawing.Color.Gray
                 FanChilos.Add(MyFanCircle)
                 Exit Select
             Case ViewTypes3D.Render
                 Dim MyPln As Polyline = Polyline.GetNGon(New Point(0, 0, 0, -1, -1), 20, Diameter / 2)
-                FanChilos.AddRange(MyPln.To3DFaces(Document, Drawing.Color.FromArgb(186, 180, 154)))
+                FanChilos.AddRange(MyPln.To3DFaces(Document, System.Drawing.Color.FromArgb(186, 180, 154)))
                 Exit Select
             Case ViewTypes3D.Hide
                 Dim MyFanCircle As New vdCircle(Document, New gPoint(0, 0), Diameter / 2)
-                MyFanCircle.PenColor.SystemColor = Drawing.Color.Gray
+                MyFanCircle.PenColor.SystemColor = System.Drawing.Color.Gray
                 FanChilos.Add(MyFanCircle)
                 Exit Select
         End Select
@@ -1810,8 +1810,8 @@ Public Class CommonSketches
         res.AddRange(GetExtruded3DPolyline(Document, pline1, H1, pColor, kp))
         ' These control-box strips are open outlines, so caps are not requested, and they are
         ' drawn in gray regardless of pColor.
-        res.Add(GetPolyfaceFromExtrusion(Document, ControlBaseFace, H1 - 0.2, False, Drawing.Color.Gray, Nothing))
-        res.Add(GetPolyfaceFromExtrusion(Document, ControlBaseFace2, H1 / 2 - 0.1, False, Drawing.Color.Gray, Nothing))
+        res.Add(GetPolyfaceFromExtrusion(Document, ControlBaseFace, H1 - 0.2, False, System.Drawing.Color.Gray, Nothing))
+        res.Add(GetPolyfaceFromExtrusion(Document, ControlBaseFace2, H1 / 2 - 0.1, False, System.Drawing.Color.Gray, Nothing))
         If NoOfFans = 1 Then
             ' A single fan has diameter W1 − 0.3 and is centred over p0. It stays flat because the
             ' fan circle is built in the XY plane.
@@ -1879,7 +1879,7 @@ Public Class CommonSketches
         ' at H2 so they do not share its plane. Example: D2 = 0.27 gives d = 0.03, so the grilles
         ' start 0.03 from the front edge and end 0.03 from the back.
         MyBasic.TranslateMatrix(-W2 / 2 + width, -D2 / 2 + d, H2 + 0.001)
-        res.AddRange(GetFCUGrilles(Document, NoOfGrilles, L, d, d, Drawing.Color.Black, MyBasic))
+        res.AddRange(GetFCUGrilles(Document, NoOfGrilles, L, d, d, System.Drawing.Color.Black, MyBasic))
 
         Dim m1 As New Matrix()
         m1.RotateXMatrix(System.Math.PI * 3 / 4)
@@ -1888,7 +1888,7 @@ Public Class CommonSketches
         ' at Y = D2/2 − 0.7·D2 = −0.2·D2, Z = 0, which is why the strip is moved there, plus 0.001
         ' outward.
         m1.TranslateMatrix(-W2 / 2 + width, -0.2 * D2 - 0.001, 0)
-        res.AddRange(GetFCUGrilles(Document, 2, L, d, d, Drawing.Color.Black, m1))
+        res.AddRange(GetFCUGrilles(Document, 2, L, d, d, System.Drawing.Color.Black, m1))
 
         Return res
     End Function

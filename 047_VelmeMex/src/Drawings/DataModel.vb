@@ -402,7 +402,7 @@ Namespace Drawings
                 sPath = Application.Current.GetFile($"drawingforms\{sPath}")
                 Return sPath
             End Function
-            Public Shared Sub AddForm(document As vdDocument, pageSize As Constants.PaperSize, formAttributes As FormAttributes, Optional logo As Drawing.Image = Nothing)
+            Public Shared Sub AddForm(document As vdDocument, pageSize As Constants.PaperSize, formAttributes As FormAttributes, Optional logo As System.Drawing.Image = Nothing)
                 Dim sPath = FormFile.GetPath(pageSize)
 
                 'Insert Design Form
@@ -425,13 +425,13 @@ Namespace Drawings
             ''' Returns Nothing when FORMLOGO is absent and when any step fails. A null value, text
             ''' that is not Base64 or bytes that are not an image are all caught here.
             ''' </summary>
-            Private Shared Function GetLogoFromAttributes(attributes As Dictionary(Of String, String)) As Drawing.Image
+            Private Shared Function GetLogoFromAttributes(attributes As Dictionary(Of String, String)) As System.Drawing.Image
                 Try
                     Dim sLogoBase64 As String = ""
                     If attributes.TryGetValue("FORMLOGO", sLogoBase64) = False Then Return Nothing
                     Dim bytes As Byte() = Convert.FromBase64String(sLogoBase64)
                     Dim ms As New System.IO.MemoryStream(bytes)
-                    Dim logo As Drawing.Image = Drawing.Image.FromStream(ms)
+                    Dim logo As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
                     ms.Close()
                     Return logo
                 Catch ex As Exception
@@ -452,7 +452,7 @@ Namespace Drawings
                 existingImage = Nothing
 
                 'Load logo
-                Dim logo As Drawing.Image = GetLogoFromAttributes(attributes)
+                Dim logo As System.Drawing.Image = GetLogoFromAttributes(attributes)
                 If logo Is Nothing Then Return
 
                 'Find location
@@ -497,7 +497,7 @@ Namespace Drawings
 
                 'add image to document
                 Dim sTemp As String = Application.Current.Folders.GetTempFilepath(".png", , True)
-                logo.Save(sTemp, Drawing.Imaging.ImageFormat.Png)
+                logo.Save(sTemp, System.Drawing.Imaging.ImageFormat.Png)
 
                 Dim nImageDef As New vdPrimaries.vdImageDef
                 nImageDef.FileName = sTemp

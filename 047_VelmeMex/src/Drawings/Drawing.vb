@@ -5,7 +5,6 @@ Imports VectorDraw.Professional.Components
 Imports VectorDraw.Professional.vdObjects
 
 Namespace Drawings
-Partial Public Class DrawingsFolder
 Public Class Drawing
   Implements ISerializable, INeedsInitialization
 
@@ -73,6 +72,5 @@ Public Class Drawing
       ms.Close()
     End Set
   End Property
-End Class
 End Class
 End Namespace

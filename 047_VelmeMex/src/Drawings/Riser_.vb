@@ -385,7 +385,7 @@ continue_while:
             ' Turned a quarter turn (π/2 radians) so the label runs up along the vertical riser,
             ' starting 5 above the bend.
             t.Rotation = System.Math.PI / 2
-            t.PenColor.SystemColor = Drawing.Color.Blue
+            t.PenColor.SystemColor = System.Drawing.Color.Blue
 
 
             l.Add(t)

@@ -307,16 +307,16 @@ Namespace Elements
 
 
             If LegendVisible Then
-                Dim Legendcolor As Color = Drawing.Color.Black
+                Dim Legendcolor As Color = System.Drawing.Color.Black
                 If selected Then
-                    Legendcolor = Drawing.Color.FromArgb(0, 255, 0)
+                    Legendcolor = System.Drawing.Color.FromArgb(0, 255, 0)
                 End If
                 ' Checked after selection, so xray and blueprint colours override the selection
                 ' green.
                 If sketchType = Architectural.Sketches.Sketcher2D.SketchType.xraySketch Then
-                    Legendcolor = Drawing.Color.LightGray
+                    Legendcolor = System.Drawing.Color.LightGray
                 ElseIf sketchType = Architectural.Sketches.Sketcher2D.SketchType.blueprintSketch Then
-                    Legendcolor = Drawing.Color.Red
+                    Legendcolor = System.Drawing.Color.Red
                 End If
                 Dim legendFigs As List(Of vdFigure) = CommonSketches.GetLegendFigures(Document, LegendPoint, Me.Name, LegendInfoLines, LegendTextHeight, LegendWidth, LegendAngle.DToR(), Legendcolor)
                 Sk.Figures.AddRange(legendFigs)
@@ -327,16 +327,16 @@ Namespace Elements
 
             If Building IsNot Nothing AndAlso Building.ViewSettings.DebugBoundingBoxes Then
                 Dim BoundingBoxPoly As vdPolyline =
-                    BoundingBox.ToPolyline().ToVdPolyline(Document, Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
+                    BoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
                 BoundingBoxPoly.Label = "099"
 
                 Dim ElementBoundingBoxPoly As vdPolyline =
-                    ElementBoundingBox.ToPolyline().ToVdPolyline(Document, Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
+                    ElementBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
                 ElementBoundingBoxPoly.Label = "099"
 
 
                 Dim vdLegendPoly As vdPolyline =
-                    LegendBoundingBox.ToPolyline().ToVdPolyline(Document, Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
+                    LegendBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
                 vdLegendPoly.Label = "099"
                 Sk.Figures.Add(BoundingBoxPoly)
                 Sk.Figures.Add(ElementBoundingBoxPoly)
@@ -364,7 +364,7 @@ Namespace Elements
         Public Overrides Function GetSketchWithoutLegend(ByVal Document As vdDocument, ByVal selected As Boolean, sketchType As Architectural.Sketches.Sketcher2D.SketchType) As Architectural.Sketches.Sketch
             Dim Sk As New Sketch(Me)
 
-            Dim Linecolor As Color = Drawing.Color.Black
+            Dim Linecolor As Color = System.Drawing.Color.Black
             Dim FillColor As Color = Color
 
             If selected Then
@@ -374,11 +374,11 @@ Namespace Elements
             ' Same order as the legend: the sketch type wins over selection, and the fill turns
             ' white.
             If sketchType = Architectural.Sketches.Sketcher2D.SketchType.xraySketch Then
-                Linecolor = Drawing.Color.LightGray
-                FillColor = Drawing.Color.White
+                Linecolor = System.Drawing.Color.LightGray
+                FillColor = System.Drawing.Color.White
             ElseIf sketchType = Architectural.Sketches.Sketcher2D.SketchType.blueprintSketch Then
-                Linecolor = Drawing.Color.Red
-                FillColor = Drawing.Color.White
+                Linecolor = System.Drawing.Color.Red
+                FillColor = System.Drawing.Color.White
             End If
 
             ' Model is dereferenced directly, so a model must be set before sketching. The 2D

@@ -1001,8 +1001,8 @@ Public Class Inverter
       Dim pm8 As gPoint = gPoint.MidPoint(p03BA, p03BB)
       Dim p8D1 As gPoint = pm8.Polar(System.Math.PI, 3 * dx1)
       Dim p8D2 As gPoint = pm8.Polar(0, 2 * dx1)
-      fg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p8D1, p8D2)) With {.LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 20, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Red), .PenWidth = 1})
-      fg.AddFigure(New vdText(Document.vdDoc, "οριο δικτύου / χρήστη", p8D1.Polar(PIdiv2, 3), 1.5 * TextHeight1, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing) With {.PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Red)})  'κόκκινη γραμμή - όριο δικτύο χρήστη                                                                            
+      fg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p8D1, p8D2)) With {.LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 20, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(System.Drawing.Color.Red), .PenWidth = 1})
+      fg.AddFigure(New vdText(Document.vdDoc, "οριο δικτύου / χρήστη", p8D1.Polar(PIdiv2, 3), 1.5 * TextHeight1, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, Nothing) With {.PenColor = New VectorDraw.Professional.vdObjects.vdColor(System.Drawing.Color.Red)})  'κόκκινη γραμμή - όριο δικτύο χρήστη                                                                            
       '-------------------------------------------------------------------------------------------------                                                     
       Dim p9 As gPoint = p07.Polar(PI3div2, dx1 + dx4)
 
@@ -1344,9 +1344,9 @@ Public Class Inverter
         p3ca = p3ca.Polar(0, dx1 + 25)
         p3cb = p3cb.Polar(0, dx1 + 25)
         p3cb1 = p3cb1.Polar(0, dx1 + 25)
-        fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2ca, p3ca)) With {.PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Red), .PenWidth = 1})
+        fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2ca, p3ca)) With {.PenColor = New VectorDraw.Professional.vdObjects.vdColor(System.Drawing.Color.Red), .PenWidth = 1})
         fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2cb, p3cb)) With {.PenWidth = 1, .LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 10})
-        fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2cb1, p3cb1)) With {.PenWidth = 1, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Blue),
+        fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2cb1, p3cb1)) With {.PenWidth = 1, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(System.Drawing.Color.Blue),
                                      .LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 5})
         p2ca = p2ca.Polar(0, dx1 + 25)
         p2cb = p2cb.Polar(0, dx1 + 25)
@@ -1357,7 +1357,7 @@ Public Class Inverter
 
     Dim p4C1a As gPoint = p2ca.Polar(0, 25)
     Dim p4C2a As gPoint = New gPoint(p4C1a.x, p01A_inverter.y)
-    fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2ca, p4C1a, p4C2a)) With {.PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Red), .PenWidth = 1})
+    fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2ca, p4C1a, p4C2a)) With {.PenColor = New VectorDraw.Professional.vdObjects.vdColor(System.Drawing.Color.Red), .PenWidth = 1})
     fsg.AddFigure(New vdText(Document.vdDoc, "BAT+", p4C2a.Polar(PIdiv2, 3), TextHeight3, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing))
 
     Dim p4C1b As gPoint = p2cb.Polar(0, 35)
@@ -1368,7 +1368,7 @@ Public Class Inverter
     Dim p4C1c As gPoint = p2cb1.Polar(0, 55)
     Dim p4C2c As gPoint = New gPoint(p4C1c.x, p01A_inverter.y)
     Dim p4C0c As gPoint = gPoint.MidPoint(p4C1c, p4C2c).Polar(System.Math.PI, 2)
-    fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2cb1, p4C1c, p4C2c)) With {.PenWidth = 1, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Blue), .LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 10})
+    fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p2cb1, p4C1c, p4C2c)) With {.PenWidth = 1, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(System.Drawing.Color.Blue), .LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 10})
     fsg.AddFigure(New vdText(Document.vdDoc, "COM", p4C2c.Polar(PIdiv2, 3), TextHeight3, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing))
     fsg.AddFigure(New vdText(Document.vdDoc, "RS485 & Enable", p4C0c, TextHeight2, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing) With {.Rotation = System.Math.PI / 2})
 
@@ -1376,7 +1376,7 @@ Public Class Inverter
     ' The communication line runs down to the level of pS1, then through pS1, pS2 and pS3 as given
     ' by the caller.
     Dim p5P2 As gPoint = New gPoint(p5P1.x, pS1.y)
-    fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p5P1, p5P2, pS1, pS2, pS3)) With {.PenWidth = 1, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(Drawing.Color.Blue), .LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 10})
+    fsg.AddFigure(New vdPolyline(Document.vdDoc, New gPoints(p5P1, p5P2, pS1, pS2, pS3)) With {.PenWidth = 1, .PenColor = New VectorDraw.Professional.vdObjects.vdColor(System.Drawing.Color.Blue), .LineType = Document.vdDoc.Document.LineTypes.FindName("DASHED"), .LineTypeScale = 10})
     fsg.AddFigure(New vdText(Document.vdDoc, "COM", p5P1.Polar(PIdiv2, 3), TextHeight3, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing))
     fsg.AddFigure(New vdText(Document.vdDoc, "RS485", gPoint.MidPoint(p5P2, pS1).Polar(PIdiv2, 3), TextHeight2, VdConstHorJust.VdTextHorCenter, VdConstVerJust.VdTextVerBaseLine, Nothing))
 

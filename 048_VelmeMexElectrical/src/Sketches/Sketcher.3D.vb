@@ -19,9 +19,9 @@ Namespace Sketches
         ''' Green marks a selected symbol in every helper below, as the plain and image boxes of
         ''' GetSymbol3DSketch do.
         ''' </summary>
-        Private Shared ReadOnly SelectedColor As Drawing.Color = Drawing.Color.FromArgb(0, 255, 0)
+        Private Shared ReadOnly SelectedColor As System.Drawing.Color = System.Drawing.Color.FromArgb(0, 255, 0)
 
-        Private Shared Function PickColor(Selected As Boolean, NormalColor As Drawing.Color) As Drawing.Color
+        Private Shared Function PickColor(Selected As Boolean, NormalColor As System.Drawing.Color) As System.Drawing.Color
             If Selected Then Return SelectedColor
             Return NormalColor
         End Function
@@ -43,21 +43,21 @@ Namespace Sketches
         ''' <summary>
         ''' A box whose base centre lies at (x, y, z) of the symbol's own frame (before rotation).
         ''' </summary>
-        Private Shared Function LocalBox(d As vdDocument, x As Double, y As Double, z As Double, Width As Double, Length As Double, Height As Double, color As Drawing.Color) As List(Of vdFigure)
+        Private Shared Function LocalBox(d As vdDocument, x As Double, y As Double, z As Double, Width As Double, Length As Double, Height As Double, color As System.Drawing.Color) As List(Of vdFigure)
             Return CommonSketches.GetBoxFigures(d, New Point(x, y, z), Width, Length, Height, 0, color)
         End Function
 
         ''' <summary>
         ''' An upright cylinder whose base centre lies at (x, y, z) of the symbol's own frame.
         ''' </summary>
-        Private Shared Function LocalCylinder(d As vdDocument, x As Double, y As Double, z As Double, Diameter As Double, Height As Double, color As Drawing.Color, CylinderResolution As Integer) As List(Of vdFigure)
+        Private Shared Function LocalCylinder(d As vdDocument, x As Double, y As Double, z As Double, Diameter As Double, Height As Double, color As System.Drawing.Color, CylinderResolution As Integer) As List(Of vdFigure)
             Return CommonSketches.GetCylinderFigures(d, Diameter, Height, color, New Point(x, y, z), System.Math.Max(CylinderResolution, 3))
         End Function
 
         ''' <summary>
         ''' A cylinder lying along the symbol's Y axis (out of the wall), its axis midpoint at (x, y, z).
         ''' </summary>
-        Private Shared Function LocalCylinderY(d As vdDocument, x As Double, y As Double, z As Double, Diameter As Double, Length As Double, color As Drawing.Color, CylinderResolution As Integer) As List(Of vdFigure)
+        Private Shared Function LocalCylinderY(d As vdDocument, x As Double, y As Double, z As Double, Diameter As Double, Length As Double, color As System.Drawing.Color, CylinderResolution As Integer) As List(Of vdFigure)
             Return CommonSketches.GetHorizontalCylinderFigures(d, Diameter, Length, New Point(x, y, z), color, System.Math.PI / 2, System.Math.Max(CylinderResolution, 3))
         End Function
 
@@ -69,9 +69,9 @@ Namespace Sketches
             If Diameter <= 0 Then Diameter = 0.3
             Dim BodyHeight As Double = If(Recessed, 0.02, Diameter / 4)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalCylinder(d, 0, 0, -BodyHeight, Diameter, BodyHeight, PickColor(Selected, Drawing.Color.LightGray), CylinderResolution))
+            res.AddRange(LocalCylinder(d, 0, 0, -BodyHeight, Diameter, BodyHeight, PickColor(Selected, System.Drawing.Color.LightGray), CylinderResolution))
             ' The diffuser is a slightly smaller disc on the underside.
-            res.AddRange(LocalCylinder(d, 0, 0, -BodyHeight - 0.005, Diameter * 0.85, 0.005, PickColor(Selected, Drawing.Color.LightYellow), CylinderResolution))
+            res.AddRange(LocalCylinder(d, 0, 0, -BodyHeight - 0.005, Diameter * 0.85, 0.005, PickColor(Selected, System.Drawing.Color.LightYellow), CylinderResolution))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
@@ -84,8 +84,8 @@ Namespace Sketches
             If Width <= 0 Then Width = 0.6
             Dim BodyHeight As Double = If(Recessed, 0.02, 0.08)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalBox(d, 0, 0, -BodyHeight, Width, Length, BodyHeight, PickColor(Selected, Drawing.Color.LightGray)))
-            res.AddRange(LocalBox(d, 0, 0, -BodyHeight - 0.005, Width * 0.9, Length * 0.95, 0.005, PickColor(Selected, Drawing.Color.LightYellow)))
+            res.AddRange(LocalBox(d, 0, 0, -BodyHeight, Width, Length, BodyHeight, PickColor(Selected, System.Drawing.Color.LightGray)))
+            res.AddRange(LocalBox(d, 0, 0, -BodyHeight - 0.005, Width * 0.9, Length * 0.95, 0.005, PickColor(Selected, System.Drawing.Color.LightYellow)))
             If LayoutWidth Then Rotation += System.Math.PI / 2
             Return PlaceFigures(res, p, Rotation)
         End Function
@@ -96,9 +96,9 @@ Namespace Sketches
         ''' </summary>
         Public Shared Function GetLinearLED3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, Length As Double, Width As Double, Height As Double, WireDiameter As Double, WireLength As Double, CylinderResolution As Integer) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalBox(d, 0, 0, -WireLength - Height, Width, Length, Height, PickColor(Selected, Drawing.Color.Silver)))
+            res.AddRange(LocalBox(d, 0, 0, -WireLength - Height, Width, Length, Height, PickColor(Selected, System.Drawing.Color.Silver)))
             For Each x As Double In {-Length / 4, Length / 4}
-                res.AddRange(LocalCylinder(d, x, 0, -WireLength, WireDiameter, WireLength, PickColor(Selected, Drawing.Color.DimGray), CylinderResolution))
+                res.AddRange(LocalCylinder(d, x, 0, -WireLength, WireDiameter, WireLength, PickColor(Selected, System.Drawing.Color.DimGray), CylinderResolution))
             Next
             Return PlaceFigures(res, p, Rotation)
         End Function
@@ -107,7 +107,7 @@ Namespace Sketches
         ''' Emergency light: a box Width by Depth by Height with its picture on the front.
         ''' </summary>
         Public Shared Function GetEmergencyLightWithBatteryBox3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, Width As Double, Depth As Double, Height As Double, FrontImageFile As String, CylinderResolution As Integer) As List(Of vdFigure)
-            Return CommonSketches.GetBoxWithImages_New(d, p, Rotation, Width, Depth, Height, PickColor(Selected, Drawing.Color.LightGray), FrontImageFile)
+            Return CommonSketches.GetBoxWithImages_New(d, p, Rotation, Width, Depth, Height, PickColor(Selected, System.Drawing.Color.LightGray), FrontImageFile)
         End Function
 
         ''' <summary>
@@ -119,9 +119,9 @@ Namespace Sketches
             Dim r As Integer = System.Math.Max(CylinderResolution, 3)
             Dim zShade As Double = -CanopyHeight - CordLength - ShadeHeight
             Dim m As New VectorDraw.Geometry.Matrix : m.TranslateMatrix(0, 0, zShade)
-            res.AddRange(CommonSketches.GetTruncatedConeFigures(d, BottomDiameter, TopDiameter, ShadeHeight, PickColor(Selected, Drawing.Color.DarkGray), r, m))
-            res.AddRange(LocalCylinder(d, 0, 0, -CanopyHeight - CordLength, 0.01, CordLength, PickColor(Selected, Drawing.Color.DimGray), r))
-            res.AddRange(LocalCylinder(d, 0, 0, -CanopyHeight, CanopyDiameter, CanopyHeight, PickColor(Selected, Drawing.Color.LightGray), r))
+            res.AddRange(CommonSketches.GetTruncatedConeFigures(d, BottomDiameter, TopDiameter, ShadeHeight, PickColor(Selected, System.Drawing.Color.DarkGray), r, m))
+            res.AddRange(LocalCylinder(d, 0, 0, -CanopyHeight - CordLength, 0.01, CordLength, PickColor(Selected, System.Drawing.Color.DimGray), r))
+            res.AddRange(LocalCylinder(d, 0, 0, -CanopyHeight, CanopyDiameter, CanopyHeight, PickColor(Selected, System.Drawing.Color.LightGray), r))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
@@ -131,9 +131,9 @@ Namespace Sketches
         ''' </summary>
         Public Shared Function GetLuminaireRoad3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, HeadLength As Double, HeadWidth As Double, HeadHeight As Double, ArmDiameter As Double, ArmLength As Double, PoleHeight As Double, CylinderResolution As Integer) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalCylinder(d, 0, 0, 0, ArmDiameter, PoleHeight, PickColor(Selected, Drawing.Color.DimGray), CylinderResolution))
-            res.AddRange(CommonSketches.GetHorizontalCylinderFigures(d, ArmDiameter, ArmLength, New Point(ArmLength / 2, 0, PoleHeight), PickColor(Selected, Drawing.Color.DimGray), 0, System.Math.Max(CylinderResolution, 3)))
-            res.AddRange(CommonSketches.GetBoxFigures(d, New Point(ArmLength + HeadLength / 2, 0, PoleHeight - HeadHeight / 2), HeadWidth, HeadLength, HeadHeight, 0, PickColor(Selected, Drawing.Color.Gray)))
+            res.AddRange(LocalCylinder(d, 0, 0, 0, ArmDiameter, PoleHeight, PickColor(Selected, System.Drawing.Color.DimGray), CylinderResolution))
+            res.AddRange(CommonSketches.GetHorizontalCylinderFigures(d, ArmDiameter, ArmLength, New Point(ArmLength / 2, 0, PoleHeight), PickColor(Selected, System.Drawing.Color.DimGray), 0, System.Math.Max(CylinderResolution, 3)))
+            res.AddRange(CommonSketches.GetBoxFigures(d, New Point(ArmLength + HeadLength / 2, 0, PoleHeight - HeadHeight / 2), HeadWidth, HeadLength, HeadHeight, 0, PickColor(Selected, System.Drawing.Color.Gray)))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
@@ -142,8 +142,8 @@ Namespace Sketches
         ''' </summary>
         Public Shared Function GetApplicaFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, CylinderResolution As Integer) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalBox(d, 0, 0.01, -0.06, 0.02, 0.12, 0.12, PickColor(Selected, Drawing.Color.LightGray)))
-            res.AddRange(LocalCylinderY(d, 0, 0.02 + 0.06, 0, 0.12, 0.12, PickColor(Selected, Drawing.Color.LightYellow), CylinderResolution))
+            res.AddRange(LocalBox(d, 0, 0.01, -0.06, 0.02, 0.12, 0.12, PickColor(Selected, System.Drawing.Color.LightGray)))
+            res.AddRange(LocalCylinderY(d, 0, 0.02 + 0.06, 0, 0.12, 0.12, PickColor(Selected, System.Drawing.Color.LightYellow), CylinderResolution))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
@@ -153,10 +153,10 @@ Namespace Sketches
         Public Shared Function GetFloorLampFigures(d As vdDocument, p As Point, Selected As Boolean, CylinderResolution As Integer) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
             Dim r As Integer = System.Math.Max(CylinderResolution, 3)
-            res.AddRange(LocalCylinder(d, 0, 0, 0, 0.3, 0.03, PickColor(Selected, Drawing.Color.DimGray), r))
-            res.AddRange(LocalCylinder(d, 0, 0, 0.03, 0.03, 1.4, PickColor(Selected, Drawing.Color.Silver), r))
+            res.AddRange(LocalCylinder(d, 0, 0, 0, 0.3, 0.03, PickColor(Selected, System.Drawing.Color.DimGray), r))
+            res.AddRange(LocalCylinder(d, 0, 0, 0.03, 0.03, 1.4, PickColor(Selected, System.Drawing.Color.Silver), r))
             Dim m As New VectorDraw.Geometry.Matrix : m.TranslateMatrix(0, 0, 1.4)
-            res.AddRange(CommonSketches.GetTruncatedConeFigures(d, 0.4, 0.25, 0.25, PickColor(Selected, Drawing.Color.Beige), r, m))
+            res.AddRange(CommonSketches.GetTruncatedConeFigures(d, 0.4, 0.25, 0.25, PickColor(Selected, System.Drawing.Color.Beige), r, m))
             Return PlaceFigures(res, p, 0)
         End Function
 
@@ -166,8 +166,8 @@ Namespace Sketches
         ''' </summary>
         Public Shared Function GetSingleSpotlight3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, CylinderResolution As Integer, Diameter As Double, Length As Double, BaseSize As Double) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalBox(d, 0, 0, -0.02, BaseSize, BaseSize, 0.02, PickColor(Selected, Drawing.Color.LightGray)))
-            res.AddRange(LocalCylinder(d, 0, 0, -0.02 - Length, Diameter, Length, PickColor(Selected, Drawing.Color.DarkGray), CylinderResolution))
+            res.AddRange(LocalBox(d, 0, 0, -0.02, BaseSize, BaseSize, 0.02, PickColor(Selected, System.Drawing.Color.LightGray)))
+            res.AddRange(LocalCylinder(d, 0, 0, -0.02 - Length, Diameter, Length, PickColor(Selected, System.Drawing.Color.DarkGray), CylinderResolution))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
@@ -179,10 +179,10 @@ Namespace Sketches
             If Count < 1 Then Count = 1
             Dim pitch As Double = Diameter * 2
             Dim RailLength As Double = Count * pitch
-            res.AddRange(LocalBox(d, 0, 0, -RailSize, RailSize, RailLength, RailSize, PickColor(Selected, Drawing.Color.LightGray)))
+            res.AddRange(LocalBox(d, 0, 0, -RailSize, RailSize, RailLength, RailSize, PickColor(Selected, System.Drawing.Color.LightGray)))
             For i As Integer = 0 To Count - 1
                 Dim x As Double = -RailLength / 2 + pitch / 2 + i * pitch
-                res.AddRange(LocalCylinder(d, x, 0, -RailSize - Length, Diameter, Length, PickColor(Selected, Drawing.Color.DarkGray), CylinderResolution))
+                res.AddRange(LocalCylinder(d, x, 0, -RailSize - Length, Diameter, Length, PickColor(Selected, System.Drawing.Color.DarkGray), CylinderResolution))
             Next
             Return PlaceFigures(res, p, Rotation)
         End Function
@@ -193,10 +193,10 @@ Namespace Sketches
         ''' </summary>
         Private Shared Function GetSchucoSocketLocalFigures(d As vdDocument, x As Double, z As Double, Selected As Boolean, UPS As Boolean, CylinderResolution As Integer, PlateSize As Double, RecessDiameter As Double, PlateDepth As Double, FaceDiameter As Double) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
-            Dim plateColor As Drawing.Color = PickColor(Selected, If(UPS, Drawing.Color.Red, Drawing.Color.WhiteSmoke))
+            Dim plateColor As System.Drawing.Color = PickColor(Selected, If(UPS, System.Drawing.Color.Red, System.Drawing.Color.WhiteSmoke))
             res.AddRange(LocalBox(d, x, PlateDepth / 2, z - PlateSize / 2, PlateDepth, PlateSize, PlateSize, plateColor))
-            res.AddRange(LocalCylinderY(d, x, PlateDepth + 0.0025, z, FaceDiameter, 0.005, PickColor(Selected, Drawing.Color.LightGray), CylinderResolution))
-            res.AddRange(LocalCylinderY(d, x, PlateDepth + 0.0055, z, RecessDiameter, 0.001, PickColor(Selected, Drawing.Color.DimGray), CylinderResolution))
+            res.AddRange(LocalCylinderY(d, x, PlateDepth + 0.0025, z, FaceDiameter, 0.005, PickColor(Selected, System.Drawing.Color.LightGray), CylinderResolution))
+            res.AddRange(LocalCylinderY(d, x, PlateDepth + 0.0055, z, RecessDiameter, 0.001, PickColor(Selected, System.Drawing.Color.DimGray), CylinderResolution))
             Return res
         End Function
 
@@ -212,7 +212,7 @@ Namespace Sketches
                 Dim x As Double = If(Vertical, 0, offset)
                 Dim z As Double = If(Vertical, -offset, 0)
                 res.AddRange(GetSchucoSocketLocalFigures(d, x, z, Selected, UPS, CylinderResolution, PlateSize, RecessDiameter, PlateDepth, FaceDiameter))
-                If Waterproof Then res.AddRange(LocalBox(d, x, PlateDepth + 0.015, z - PlateSize * 0.45, 0.02, PlateSize * 0.9, PlateSize * 0.9, PickColor(Selected, Drawing.Color.LightSteelBlue)))
+                If Waterproof Then res.AddRange(LocalBox(d, x, PlateDepth + 0.015, z - PlateSize * 0.45, 0.02, PlateSize * 0.9, PlateSize * 0.9, PickColor(Selected, System.Drawing.Color.LightSteelBlue)))
             Next
             Return PlaceFigures(res, p, Rotation)
         End Function
@@ -224,11 +224,11 @@ Namespace Sketches
         Public Shared Function GetSingleSchucoSocketFloorMounted3DFigures(d As vdDocument, p As Point, Selected As Boolean, UPS As Boolean, WithLid As Boolean, Rotation As Double, CylinderResolution As Integer, PlateSize As Double, RecessDiameter As Double, PlateDepth As Double, FaceDiameter As Double) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
             Dim r As Integer = System.Math.Max(CylinderResolution, 3)
-            res.AddRange(LocalBox(d, 0, 0, 0, PlateSize * 1.5, PlateSize * 1.5, PlateDepth, PickColor(Selected, Drawing.Color.Gray)))
-            res.AddRange(LocalBox(d, 0, 0, PlateDepth, PlateSize, PlateSize, 0.002, PickColor(Selected, If(UPS, Drawing.Color.Red, Drawing.Color.WhiteSmoke))))
-            res.AddRange(LocalCylinder(d, 0, 0, PlateDepth + 0.002, FaceDiameter, 0.005, PickColor(Selected, Drawing.Color.LightGray), r))
-            res.AddRange(LocalCylinder(d, 0, 0, PlateDepth + 0.007, RecessDiameter, 0.001, PickColor(Selected, Drawing.Color.DimGray), r))
-            If WithLid Then res.AddRange(LocalBox(d, 0, -PlateSize * 0.75, PlateDepth, 0.005, PlateSize * 1.5, PlateSize, PickColor(Selected, Drawing.Color.DarkGray)))
+            res.AddRange(LocalBox(d, 0, 0, 0, PlateSize * 1.5, PlateSize * 1.5, PlateDepth, PickColor(Selected, System.Drawing.Color.Gray)))
+            res.AddRange(LocalBox(d, 0, 0, PlateDepth, PlateSize, PlateSize, 0.002, PickColor(Selected, If(UPS, System.Drawing.Color.Red, System.Drawing.Color.WhiteSmoke))))
+            res.AddRange(LocalCylinder(d, 0, 0, PlateDepth + 0.002, FaceDiameter, 0.005, PickColor(Selected, System.Drawing.Color.LightGray), r))
+            res.AddRange(LocalCylinder(d, 0, 0, PlateDepth + 0.007, RecessDiameter, 0.001, PickColor(Selected, System.Drawing.Color.DimGray), r))
+            If WithLid Then res.AddRange(LocalBox(d, 0, -PlateSize * 0.75, PlateDepth, 0.005, PlateSize * 1.5, PlateSize, PickColor(Selected, System.Drawing.Color.DarkGray)))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
@@ -238,20 +238,20 @@ Namespace Sketches
         ''' </summary>
         Private Shared Function GetSwitchFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, Waterproof As Boolean, Rockers As Integer, PlateSize As Double, PlateDepth As Double, RockerSize As Double, RockerDepth As Double) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalBox(d, 0, PlateDepth / 2, -PlateSize / 2, PlateDepth, PlateSize, PlateSize, PickColor(Selected, Drawing.Color.WhiteSmoke)))
+            res.AddRange(LocalBox(d, 0, PlateDepth / 2, -PlateSize / 2, PlateDepth, PlateSize, PlateSize, PickColor(Selected, System.Drawing.Color.WhiteSmoke)))
             ' Rockers = 0 leaves the plate bare for a button or knob.
             Dim rockerWidth As Double = RockerSize / System.Math.Max(Rockers, 1)
             For i As Integer = 0 To Rockers - 1
                 Dim x As Double = -RockerSize / 2 + rockerWidth / 2 + i * rockerWidth
-                res.AddRange(LocalBox(d, x, PlateDepth + RockerDepth / 2, -RockerSize / 2, RockerDepth, rockerWidth * 0.95, RockerSize, PickColor(Selected, Drawing.Color.LightGray)))
+                res.AddRange(LocalBox(d, x, PlateDepth + RockerDepth / 2, -RockerSize / 2, RockerDepth, rockerWidth * 0.95, RockerSize, PickColor(Selected, System.Drawing.Color.LightGray)))
             Next
-            If Waterproof Then res.AddRange(LocalBox(d, 0, PlateDepth + RockerDepth + 0.01, -PlateSize * 0.45, 0.02, PlateSize * 0.9, PlateSize * 0.9, PickColor(Selected, Drawing.Color.LightSteelBlue)))
+            If Waterproof Then res.AddRange(LocalBox(d, 0, PlateDepth + RockerDepth + 0.01, -PlateSize * 0.45, 0.02, PlateSize * 0.9, PlateSize * 0.9, PickColor(Selected, System.Drawing.Color.LightSteelBlue)))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
         Public Shared Function GetSingleSwitch3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, Waterproof As Boolean, Illuminated As Boolean, CylinderResolution As Integer, PlateSize As Double, PlateDepth As Double, RockerSize As Double, RockerDepth As Double) As List(Of vdFigure)
             Dim res = GetSwitchFigures(d, p, Rotation, Selected, Waterproof, 1, PlateSize, PlateDepth, RockerSize, RockerDepth)
-            If Illuminated Then res.AddRange(PlaceFigures(LocalCylinderY(d, 0, PlateDepth + RockerDepth + 0.001, -RockerSize / 4, 0.005, 0.002, PickColor(Selected, Drawing.Color.Orange), CylinderResolution), p, Rotation))
+            If Illuminated Then res.AddRange(PlaceFigures(LocalCylinderY(d, 0, PlateDepth + RockerDepth + 0.001, -RockerSize / 4, 0.005, 0.002, PickColor(Selected, System.Drawing.Color.Orange), CylinderResolution), p, Rotation))
             Return res
         End Function
 
@@ -259,7 +259,7 @@ Namespace Sketches
             Dim res = GetSwitchFigures(d, p, Rotation, Selected, Waterproof, 2, PlateSize, PlateDepth, RockerSize, RockerDepth)
             If Illuminated Then
                 For Each x As Double In {-RockerSize / 4, RockerSize / 4}
-                    res.AddRange(PlaceFigures(LocalCylinderY(d, x, PlateDepth + RockerDepth + 0.001, -RockerSize / 4, 0.005, 0.002, PickColor(Selected, Drawing.Color.Orange), CylinderResolution), p, Rotation))
+                    res.AddRange(PlaceFigures(LocalCylinderY(d, x, PlateDepth + RockerDepth + 0.001, -RockerSize / 4, 0.005, 0.002, PickColor(Selected, System.Drawing.Color.Orange), CylinderResolution), p, Rotation))
                 Next
             End If
             Return res
@@ -270,7 +270,7 @@ Namespace Sketches
         ''' </summary>
         Public Shared Function GetButtonSwitch3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, Waterproof As Boolean, CylinderResolution As Integer, PlateSize As Double, PlateDepth As Double, RockerSize As Double, RockerDepth As Double) As List(Of vdFigure)
             Dim res = GetSwitchFigures(d, p, Rotation, Selected, Waterproof, 0, PlateSize, PlateDepth, RockerSize, RockerDepth)
-            res.AddRange(PlaceFigures(LocalCylinderY(d, 0, PlateDepth + RockerDepth / 2, 0, RockerSize / 2, RockerDepth, PickColor(Selected, Drawing.Color.LightGray), CylinderResolution), p, Rotation))
+            res.AddRange(PlaceFigures(LocalCylinderY(d, 0, PlateDepth + RockerDepth / 2, 0, RockerSize / 2, RockerDepth, PickColor(Selected, System.Drawing.Color.LightGray), CylinderResolution), p, Rotation))
             Return res
         End Function
 
@@ -279,7 +279,7 @@ Namespace Sketches
         ''' </summary>
         Public Shared Function GetDimmerSwitch3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, Waterproof As Boolean, CylinderResolution As Integer, PlateSize As Double, PlateDepth As Double, RockerSize As Double, RockerDepth As Double) As List(Of vdFigure)
             Dim res = GetSwitchFigures(d, p, Rotation, Selected, Waterproof, 0, PlateSize, PlateDepth, RockerSize, RockerDepth)
-            res.AddRange(PlaceFigures(LocalCylinderY(d, 0, PlateDepth + RockerDepth, 0, RockerSize / 2, RockerDepth * 2, PickColor(Selected, Drawing.Color.DimGray), CylinderResolution), p, Rotation))
+            res.AddRange(PlaceFigures(LocalCylinderY(d, 0, PlateDepth + RockerDepth, 0, RockerSize / 2, RockerDepth * 2, PickColor(Selected, System.Drawing.Color.DimGray), CylinderResolution), p, Rotation))
             Return res
         End Function
 
@@ -313,15 +313,15 @@ Namespace Sketches
         Private Shared Function GetBoardFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, Width As Double, Height As Double, Depth As Double, DoorThickness As Double, Columns As Integer, Rows As Integer) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
             If Columns < 1 Then Columns = 1
-            res.AddRange(LocalBox(d, 0, Depth / 2, 0, Depth, Width, Height, PickColor(Selected, Drawing.Color.LightGray)))
-            res.AddRange(LocalBox(d, 0, Depth + DoorThickness / 2, 0.01, DoorThickness, Width - 0.02, Height - 0.02, PickColor(Selected, Drawing.Color.Gainsboro)))
+            res.AddRange(LocalBox(d, 0, Depth / 2, 0, Depth, Width, Height, PickColor(Selected, System.Drawing.Color.LightGray)))
+            res.AddRange(LocalBox(d, 0, Depth + DoorThickness / 2, 0.01, DoorThickness, Width - 0.02, Height - 0.02, PickColor(Selected, System.Drawing.Color.Gainsboro)))
             Dim colWidth As Double = Width / Columns
             For i As Integer = 1 To Columns - 1
-                res.AddRange(LocalBox(d, -Width / 2 + i * colWidth, Depth + DoorThickness + 0.001, 0.02, 0.002, 0.005, Height - 0.04, PickColor(Selected, Drawing.Color.DimGray)))
+                res.AddRange(LocalBox(d, -Width / 2 + i * colWidth, Depth + DoorThickness + 0.001, 0.02, 0.002, 0.005, Height - 0.04, PickColor(Selected, System.Drawing.Color.DimGray)))
             Next
             For j As Integer = 1 To Rows
                 Dim z As Double = j * Height / (Rows + 1)
-                res.AddRange(LocalBox(d, 0, Depth + DoorThickness + 0.001, z, 0.002, Width - 0.04, 0.005, PickColor(Selected, Drawing.Color.DimGray)))
+                res.AddRange(LocalBox(d, 0, Depth + DoorThickness + 0.001, z, 0.002, Width - 0.04, 0.005, PickColor(Selected, System.Drawing.Color.DimGray)))
             Next
             Return PlaceFigures(res, p, Rotation)
         End Function
@@ -331,8 +331,8 @@ Namespace Sketches
         ''' </summary>
         Public Shared Function GetAbsorber3DFigures(d As vdDocument, p As Point, Rotation As Double, Selected As Boolean, CylinderResolution As Integer) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
-            res.AddRange(LocalBox(d, 0, 0.25, 0, 0.5, 0.6, 0.1, PickColor(Selected, Drawing.Color.Silver)))
-            res.AddRange(LocalBox(d, 0, 0.125, 0.1, 0.25, 0.25, 0.5, PickColor(Selected, Drawing.Color.Silver)))
+            res.AddRange(LocalBox(d, 0, 0.25, 0, 0.5, 0.6, 0.1, PickColor(Selected, System.Drawing.Color.Silver)))
+            res.AddRange(LocalBox(d, 0, 0.125, 0.1, 0.25, 0.25, 0.5, PickColor(Selected, System.Drawing.Color.Silver)))
             Return PlaceFigures(res, p, Rotation)
         End Function
 
@@ -345,10 +345,10 @@ Namespace Sketches
             Dim finWidth As Double = Width / fins
             For i As Integer = 0 To fins - 1
                 Dim x As Double = -Width / 2 + finWidth / 2 + i * finWidth
-                res.AddRange(LocalBox(d, x, Depth / 2, 0.1, Depth * 0.6, finWidth * 0.8, Height - 0.1, PickColor(Selected, Drawing.Color.WhiteSmoke)))
+                res.AddRange(LocalBox(d, x, Depth / 2, 0.1, Depth * 0.6, finWidth * 0.8, Height - 0.1, PickColor(Selected, System.Drawing.Color.WhiteSmoke)))
             Next
             For Each x As Double In {-Width / 2 + 0.05, Width / 2 - 0.05}
-                res.AddRange(LocalBox(d, x, Depth / 2, 0, Depth, 0.03, 0.1, PickColor(Selected, Drawing.Color.DimGray)))
+                res.AddRange(LocalBox(d, x, Depth / 2, 0, Depth, 0.03, 0.1, PickColor(Selected, System.Drawing.Color.DimGray)))
             Next
             Return PlaceFigures(res, p, Rotation)
         End Function
@@ -357,14 +357,14 @@ Namespace Sketches
         ''' Water heater: an upright cylinder of Radius and Height with a dome-less flat top.
         ''' </summary>
         Public Shared Function GetWaterHeater3DFigures(d As vdDocument, p As Point, Selected As Boolean, CylinderResolution As Integer, Radius As Double, Height As Double) As List(Of vdFigure)
-            Return CommonSketches.GetCylinderFigures(d, Radius * 2, Height, PickColor(Selected, Drawing.Color.WhiteSmoke), New Point(p.X, p.Y, p.Z), System.Math.Max(CylinderResolution, 3))
+            Return CommonSketches.GetCylinderFigures(d, Radius * 2, Height, PickColor(Selected, System.Drawing.Color.WhiteSmoke), New Point(p.X, p.Y, p.Z), System.Math.Max(CylinderResolution, 3))
         End Function
 
         ''' <summary>
         ''' Symbol lc6003: a 0.5 m marker box, as the other lc codes draw, with a cylinder on top
         ''' that tells it apart.
         ''' </summary>
-        Public Shared Function Get3DForSymbolLC6003(d As vdDocument, p As Point, color As Drawing.Color) As List(Of vdFigure)
+        Public Shared Function Get3DForSymbolLC6003(d As vdDocument, p As Point, color As System.Drawing.Color) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
             res.AddRange(LocalBox(d, 0, 0, 0, 0.5, 0.5, 0.5, color))
             res.AddRange(LocalCylinder(d, 0, 0, 0.5, 0.3, 0.2, color, 20))

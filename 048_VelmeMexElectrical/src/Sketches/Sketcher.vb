@@ -22,7 +22,7 @@ Namespace Sketches
             Dim pInsPt As New Geometry.Point(s.InsertionPoint) : pInsPt.Z = s.Floor.Elevation + s.Elevation
             ' ObjectColor feeds only the plain and image boxes. Helpers that take Selected pick
             ' their own colours.
-            Dim ObjectColor As Drawing.Color = Drawing.Color.LightGray : If Selected Then ObjectColor = Drawing.Color.FromArgb(0, 255, 0)
+            Dim ObjectColor As System.Drawing.Color = System.Drawing.Color.LightGray : If Selected Then ObjectColor = System.Drawing.Color.FromArgb(0, 255, 0)
             ' dRot is the symbol rotation converted from degrees to radians for the helpers. Cases
             ' that pass 0 or no rotation ignore it.
             Dim dRot As Double = Geometry.Angle.DToR(s.Rotation, False)
@@ -125,7 +125,7 @@ Namespace Sketches
                     Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxWithImages_New(d, pInsPt, dRot, 0.3, 0.1, 0.15, ObjectColor, "3d\emergency-exit.gif"), False)
 
                 Case "lt1003", "lt1001", "lt1002"
-                    Dim ColorSide As Drawing.Color = Drawing.Color.Yellow : If Selected Then ColorSide = Drawing.Color.FromArgb(0, 255, 0)
+                    Dim ColorSide As System.Drawing.Color = System.Drawing.Color.Yellow : If Selected Then ColorSide = System.Drawing.Color.FromArgb(0, 255, 0)
                     ' No rotation is passed to the cylinder. Its side colour is yellow, or the
                     ' same pure green as other selected symbols.
                     Dim c As List(Of VectorDraw.Professional.vdPrimaries.vdFigure) = CommonSketches.GetCylinderFigures(d, 0.3, 0.1, ColorSide, pInsPt, CylinderResolution, CommonSketches.KapakiaStyles.Kappakia)
@@ -344,28 +344,28 @@ Namespace Sketches
                     ' These marker boxes pass a rotation of 0, so the symbol rotation is ignored.
                     ' Selection shows as LightGreen rather than the pure green used by
                     ' ObjectColor.
-                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, Drawing.Color.LightGreen), False)
-                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, Drawing.Color.Red), False)
+                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, System.Drawing.Color.LightGreen), False)
+                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, System.Drawing.Color.Red), False)
 
                 Case "accc1001"
-                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, Drawing.Color.LightGreen), False)
-                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, Drawing.Color.Blue), False)
+                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, System.Drawing.Color.LightGreen), False)
+                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, System.Drawing.Color.Blue), False)
 
                 Case "eiba2001"
-                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, Drawing.Color.LightGreen), False)
-                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, Drawing.Color.Green), False)
+                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, System.Drawing.Color.LightGreen), False)
+                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.5, 0.5, 0.5, 0, System.Drawing.Color.Green), False)
 
                 Case "lc6003"
                     ' Only the colour is passed, so neither rotation nor the selection green of
                     ' other symbols applies here.
-                    If Selected Then Return New Architectural.Sketches.Sketch(s, Get3DForSymbolLC6003(d, pInsPt, Drawing.Color.LightGreen), False)
-                    Return New Architectural.Sketches.Sketch(s, Get3DForSymbolLC6003(d, pInsPt, Drawing.Color.Magenta), False)
+                    If Selected Then Return New Architectural.Sketches.Sketch(s, Get3DForSymbolLC6003(d, pInsPt, System.Drawing.Color.LightGreen), False)
+                    Return New Architectural.Sketches.Sketch(s, Get3DForSymbolLC6003(d, pInsPt, System.Drawing.Color.Magenta), False)
 
                 Case "ea1002"
                     Dim dExplosiveAngle As Double = s.Rotation / 360.0 * 2 * LEFT
                     ' The rotation comes from s.RotationRad rather than dRot.
-                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.05, 0.3, 1.5, s.RotationRad, Drawing.Color.LightGreen), False)
-                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.05, 0.3, 1.5, s.RotationRad, Drawing.Color.Chocolate), False)
+                    If Selected Then Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.05, 0.3, 1.5, s.RotationRad, System.Drawing.Color.LightGreen), False)
+                    Return New Architectural.Sketches.Sketch(s, CommonSketches.GetBoxFigures(d, pInsPt, 0.05, 0.3, 1.5, s.RotationRad, System.Drawing.Color.Chocolate), False)
 
                 ' Unknown codes return Nothing rather than an empty sketch, so callers must check
                 ' for it.

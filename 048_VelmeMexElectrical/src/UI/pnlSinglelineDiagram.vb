@@ -150,14 +150,14 @@ Partial Public Class pnlSinglelineDiagram
                     .AllowSelection = False
                     .PrinterSettings.MaximumPage = _PageCount
                     .PrinterSettings.MinimumPage = 1
-                    .PrinterSettings.PrintRange = Drawing.Printing.PrintRange.AllPages
+                    .PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.AllPages
                     .PrinterSettings.FromPage = 1
                     .PrinterSettings.ToPage = _PageCount
                     ' On cancel, Exit Select skips printing, but EnableDisableTools still runs and
                     ' True is returned.
                     If .ShowDialog() <> DialogResult.OK Then Exit Select
                 End With
-                Dim settings = New Drawing.Printing.PrinterSettings()
+                Dim settings = New System.Drawing.Printing.PrinterSettings()
                 ' Only the paper name and printer name are taken from the dialog. Landscape is
                 ' always forced on.
                 VD.BaseControl.LayOut.Printer.LandScape = True

@@ -736,7 +736,7 @@ Namespace Elements
         Public Function GetIndoorSketch3D(ByVal Document As vdDocument, Optional ByVal Color As Color = Nothing) As Sketch
             Dim sk As New Sketch(Me)
 
-            Dim tColor As Color = Drawing.Color.LightGray
+            Dim tColor As Color = System.Drawing.Color.LightGray
             ' Color defaults to Nothing, which for a Color structure is Color.Empty. Passing
             ' Color.Empty gives light gray.
             If Color <> Nothing Then

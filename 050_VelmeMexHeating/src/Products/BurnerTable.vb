@@ -35,16 +35,16 @@ Public Class BurnerTable
         End Get
     End Property
 
-    Public Overrides ReadOnly Property ModelGroupProperties As List(Of TSystem.Triple(Of String, String(), Drawing.Color))
+    Public Overrides ReadOnly Property ModelGroupProperties As List(Of TSystem.Triple(Of String, String(), System.Drawing.Color))
         Get
-            Dim ModelGroupPropertiesList As New List(Of TSystem.Triple(Of String, String(), Drawing.Color))
-            ModelGroupPropertiesList.Add(New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupModels", {"Name", "Qmin", "Qmax", "CatalogueNo", "ProductDataSheet",
-                                                                                                       "UNBOUND_PDFButton", "UNBOUND_GSearch"}, Drawing.Color.Azure))
+            Dim ModelGroupPropertiesList As New List(Of TSystem.Triple(Of String, String(), System.Drawing.Color))
+            ModelGroupPropertiesList.Add(New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupModels", {"Name", "Qmin", "Qmax", "CatalogueNo", "ProductDataSheet",
+                                                                                                       "UNBOUND_PDFButton", "UNBOUND_GSearch"}, System.Drawing.Color.Azure))
 
             ' Inserting at 1 and then 2 gives the group order Models, Dimensions, Motor.
-            ModelGroupPropertiesList.Insert(1, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupDimensions", {"Height", "Length", "Depth", "kg"}, Drawing.Color.AntiqueWhite))
-            ModelGroupPropertiesList.Insert(2, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupMotor",
-                                                            {"POWER", "VOLTAGE", "FREQUENCY", "PHASES"}, Drawing.Color.LightYellow))
+            ModelGroupPropertiesList.Insert(1, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupDimensions", {"Height", "Length", "Depth", "kg"}, System.Drawing.Color.AntiqueWhite))
+            ModelGroupPropertiesList.Insert(2, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupMotor",
+                                                            {"POWER", "VOLTAGE", "FREQUENCY", "PHASES"}, System.Drawing.Color.LightYellow))
 
             Return ModelGroupPropertiesList
         End Get

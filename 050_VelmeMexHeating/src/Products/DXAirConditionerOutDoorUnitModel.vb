@@ -457,7 +457,7 @@ Namespace Products
                     OU_LiquidPort1,
                     Piping.Products.ModelConnection.Directions.Up,
                     Piping.Products.ConnectionPort.ConnectionTypes.Accessories,
-                    Piping.Elements.PipeRunningFluid.Refrigerant_Liquid, Drawing.Color.Magenta,
+                    Piping.Elements.PipeRunningFluid.Refrigerant_Liquid, System.Drawing.Color.Magenta,
                     String.Format("{0}.OU.Liquid", Name),
                     Nothing, Nothing, 0.08)
             End Get
@@ -474,7 +474,7 @@ Namespace Products
                     OU_GasPort2,
                     Piping.Products.ModelConnection.Directions.Down,
                     Piping.Products.ConnectionPort.ConnectionTypes.Accessories,
-                    Piping.Elements.PipeRunningFluid.Refrigerant_Gas, Drawing.Color.Green,
+                    Piping.Elements.PipeRunningFluid.Refrigerant_Gas, System.Drawing.Color.Green,
                     String.Format("{0}.OU.LGas", Name),
                     Nothing, Nothing, 0.08)
             End Get
@@ -490,8 +490,8 @@ Namespace Products
 
             ' Both colours come from the selection state and sketch type, so a selected unit is
             ' drawn differently from an unselected one.
-            Dim penColor As Drawing.Color = Architectural.Sketches.Sketcher2D.GetProperPenColor2D(selected, sketchType)
-            Dim fillColor As Drawing.Color = Architectural.Sketches.Sketcher2D.GetProperFillColor2D(selected, sketchType)
+            Dim penColor As System.Drawing.Color = Architectural.Sketches.Sketcher2D.GetProperPenColor2D(selected, sketchType)
+            Dim fillColor As System.Drawing.Color = Architectural.Sketches.Sketcher2D.GetProperFillColor2D(selected, sketchType)
 
             Dim pLocationPoint0 As Geometry.Point = Point.Zero
 
@@ -537,7 +537,7 @@ Namespace Products
             Return newFigures
         End Function
 
-        Public Function GetOutDoorUnit3DFiguresPlusPorts(Document As VectorDraw.Professional.vdObjects.vdDocument, pColor As Drawing.Color, LenUnit As Integer, RenderMode As ViewTypes3D, CurveResolution As Integer, lAssemblyView As Boolean) As List(Of vdFigure)
+        Public Function GetOutDoorUnit3DFiguresPlusPorts(Document As VectorDraw.Professional.vdObjects.vdDocument, pColor As System.Drawing.Color, LenUnit As Integer, RenderMode As ViewTypes3D, CurveResolution As Integer, lAssemblyView As Boolean) As List(Of vdFigure)
             Dim pOutDoorUnit3DFigures As New List(Of vdFigure)
 
             Dim pOutDoorUnitFigures As New List(Of vdFigure)
@@ -563,7 +563,7 @@ Namespace Products
         End Function
 
 
-        Public Function GetModel3DFigures(document As VectorDraw.Professional.vdObjects.vdDocument, pColor As Drawing.Color, LenUnit As Integer, RenderMode As ViewTypes3D, CurveResolution As Integer, lAssemblyView As Boolean) As List(Of vdFigure)
+        Public Function GetModel3DFigures(document As VectorDraw.Professional.vdObjects.vdDocument, pColor As System.Drawing.Color, LenUnit As Integer, RenderMode As ViewTypes3D, CurveResolution As Integer, lAssemblyView As Boolean) As List(Of vdFigure)
 
             Dim figures3D As New List(Of vdFigure)
 

@@ -147,7 +147,7 @@ Public Class FCUModel
             ' Dimensions are stored in mm, but port geometry works in metres. That is why each
             ' value is divided by 1000.
             Dim l1 As Geometry.Line = Me.Port1.GetVectorOnSurface(Me.Center, 0, Me.Length / 1000, Me.Depth / 1000, Me.Height / 1000, ModelConnection.Directions.Inlet)
-            Dim Cp1 = New ConnectionPort(l1, Me.Port1, ModelConnection.Directions.Inlet, ConnectionPort.ConnectionTypes.Terminal, PipeRunningFluid.H_IN, Drawing.Color.Red, Name &
+            Dim Cp1 = New ConnectionPort(l1, Me.Port1, ModelConnection.Directions.Inlet, ConnectionPort.ConnectionTypes.Terminal, PipeRunningFluid.H_IN, System.Drawing.Color.Red, Name &
       "-Inlet")
             If OutletPairPort Is Nothing Then
                 OutletPairPort = Me.ConnectionPortOutlet(Cp1)
@@ -165,7 +165,7 @@ Public Class FCUModel
     Public ReadOnly Property ConnectionPortOutlet(Optional InletPairPort As ConnectionPort = Nothing) As ConnectionPort
         Get
             Dim l1 As Geometry.Line = Me.Port2.GetVectorOnSurface(Me.Center, 0, Me.Length / 1000, Me.Depth / 1000, Me.Height / 1000, ModelConnection.Directions.Outlet)
-            Dim Cp1 = New ConnectionPort(l1, Me.Port2, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.Terminal, PipeRunningFluid.H_OUT, Drawing.Color.Blue, Name & "-Outlet")
+            Dim Cp1 = New ConnectionPort(l1, Me.Port2, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.Terminal, PipeRunningFluid.H_OUT, System.Drawing.Color.Blue, Name & "-Outlet")
             If InletPairPort Is Nothing Then
                 InletPairPort = Me.ConnectionPortInlet(Cp1)
             End If
@@ -1099,7 +1099,7 @@ Public Class FCUModel
 #Region "FCU Model in 3D"
 
     Public Function GetModel3DFigures(doc As vdDocument,
-                                 penColor As Drawing.Color,
+                                 penColor As System.Drawing.Color,
                                  LengthUnit As Integer,
                                  RenderMode As ViewTypes3D,
                                  CurveResolution As Integer,
@@ -1224,7 +1224,7 @@ Public Class FCUModel
         ' The grilles are lifted 0.001 above the top face so they are not coplanar with it.
         MatrixGrilles1.TranslateMatrix(-L / 2 + X0, -D / 2 + PitchGrille, H + 0.001)
 
-        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, PitchGrille, PitchGrille, Drawing.Color.Black, MatrixGrilles1))
+        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, PitchGrille, PitchGrille, System.Drawing.Color.Black, MatrixGrilles1))
 
         Dim MatrixGrilles2 = New VectorDraw.Geometry.Matrix
         ' 3π/4 (135°) tilts the second grille set onto the sloping lower front face. The -0.001
@@ -1232,7 +1232,7 @@ Public Class FCUModel
         MatrixGrilles2.RotateXMatrix(2.356194490192345)
         MatrixGrilles2.TranslateMatrix(-L / 2 + X0, -D * 0.2 - 0.001, 0)
 
-        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, 2, GrossGrilleWidth, PitchGrille, PitchGrille, Drawing.Color.Black, MatrixGrilles2))
+        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, 2, GrossGrilleWidth, PitchGrille, PitchGrille, System.Drawing.Color.Black, MatrixGrilles2))
 
         Return resultList
     End Function
@@ -1285,7 +1285,7 @@ Public Class FCUModel
         Dim pPanel As New Polyline(True, {p3, p5, p16, p15})
 
 
-        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetExtruded3DPolyline(doc, pPanel, L, Drawing.Color.Black, 1, LocalMatrix))
+        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetExtruded3DPolyline(doc, pPanel, L, System.Drawing.Color.Black, 1, LocalMatrix))
         If FCUTable.HasPlenumBox Then
             ' The inlet plenum box sits directly below Center, lowered by its own height. The
             ' outlet box starts at the top of the body, at H.
@@ -1340,7 +1340,7 @@ Public Class FCUModel
         LocalMatrixGrillesOutlet.RotateXMatrix(PI / 4)
         LocalMatrixGrillesOutlet.TranslateMatrix(-L / 2 + X0, -D / 2, H - D / 2 + 0.001)
 
-        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, LinePitch, LinePitch, Drawing.Color.Black, LocalMatrixGrillesOutlet))
+        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, LinePitch, LinePitch, System.Drawing.Color.Black, LocalMatrixGrillesOutlet))
 
         Return resultList
     End Function
@@ -1376,8 +1376,8 @@ Public Class FCUModel
         'feet
         If lADDFeet Then
             ' Feet are extruded from Z = 0 with no matrix, filling the gap below the raised body.
-            resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetExtruded3DPolyline(doc, LeftFoot, Foot, Drawing.Color.Gray, 0))
-            resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetExtruded3DPolyline(doc, RightFoot, Foot, Drawing.Color.Gray, 0))
+            resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetExtruded3DPolyline(doc, LeftFoot, Foot, System.Drawing.Color.Gray, 0))
+            resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetExtruded3DPolyline(doc, RightFoot, Foot, System.Drawing.Color.Gray, 0))
         End If
 
         Dim X0 = 0.1
@@ -1392,7 +1392,7 @@ Public Class FCUModel
         ' The top grille is placed 1 mm above the body top, which sits at H + Foot.
         MatrixGrilles1.TranslateMatrix(-L / 2 + X0, -D / 2 + PitchGrille, H + 0.001 + Foot)
 
-        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, PitchGrille, PitchGrille, Drawing.Color.Black, MatrixGrilles1))
+        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, PitchGrille, PitchGrille, System.Drawing.Color.Black, MatrixGrilles1))
         Dim MatrixGrilles2 = New VectorDraw.Geometry.Matrix
 
         ' A front air intake puts the second grille upright on the front face, 1 mm proud of it.
@@ -1403,7 +1403,7 @@ Public Class FCUModel
         Else
             MatrixGrilles2.TranslateMatrix(-L / 2 + X0, -D / 2 + PitchGrille, Foot - 0.001)
         End If
-        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, PitchGrille, PitchGrille, Drawing.Color.Black, MatrixGrilles2))
+        resultList.AddRange(VelmeMex.Drawings.CommonSketches.GetFCUGrilles(doc, N_GrilleFaces, GrossGrilleWidth, PitchGrille, PitchGrille, System.Drawing.Color.Black, MatrixGrilles2))
 
         Return resultList
     End Function

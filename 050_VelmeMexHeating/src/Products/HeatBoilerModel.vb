@@ -332,7 +332,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
             ' The body size is held in millimetres and handed over in metres, e.g. the default 600
             ' × 800 × 900 becomes 0.6, 0.8 and 0.9.
             Dim c1 As Line = Port1.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000, ModelConnection.Directions.Inlet)
-            Dim con1 As New ConnectionPort(Port:=c1, ModelConnection:=Port1, d:=ModelConnection.Directions.Inlet, ConnectionType:=ConnectionPort.ConnectionTypes.normal, RunningFluids:=PipeRunningFluid.Water, color:=Drawing.Color.Blue, Name:=String.Format("{0}-Inlet", Me.Name), Pair:=Nothing, RoutingBaseline:=Nothing, BaselinePrecision:=0.08)
+            Dim con1 As New ConnectionPort(Port:=c1, ModelConnection:=Port1, d:=ModelConnection.Directions.Inlet, ConnectionType:=ConnectionPort.ConnectionTypes.normal, RunningFluids:=PipeRunningFluid.Water, color:=System.Drawing.Color.Blue, Name:=String.Format("{0}-Inlet", Me.Name), Pair:=Nothing, RoutingBaseline:=Nothing, BaselinePrecision:=0.08)
             ' Without a pair, this builds the outlet and passes itself in, so the outlet does not
             ' build another inlet and the two getters stop after one step. Each read returns new
             ' objects, so repeated reads give ports that are not the same instances.
@@ -355,7 +355,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
     ReadOnly Property ConnectionPortWaterOutlet(Optional InletPairPort As ConnectionPort = Nothing) As ConnectionPort
         Get
             Dim c1 As Line = Port2.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000, ModelConnection.Directions.Outlet)
-            Dim con2 As New ConnectionPort(Port:=c1, ModelConnection:=Port2, d:=ModelConnection.Directions.Outlet, ConnectionType:=ConnectionPort.ConnectionTypes.normal, RunningFluids:=PipeRunningFluid.Steam, color:=Drawing.Color.Red, Name:=String.Format("{0}-Outlet", Me.Name), Pair:=Nothing, RoutingBaseline:=Nothing, BaselinePrecision:=0.08)
+            Dim con2 As New ConnectionPort(Port:=c1, ModelConnection:=Port2, d:=ModelConnection.Directions.Outlet, ConnectionType:=ConnectionPort.ConnectionTypes.normal, RunningFluids:=PipeRunningFluid.Steam, color:=System.Drawing.Color.Red, Name:=String.Format("{0}-Outlet", Me.Name), Pair:=Nothing, RoutingBaseline:=Nothing, BaselinePrecision:=0.08)
             ' This mirrors the inlet getter: passing itself in stops the mutual recursion after
             ' one level.
             If InletPairPort Is Nothing Then InletPairPort = Me.ConnectionPortWaterInlet(con2)
@@ -376,7 +376,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
         Get
             Dim c1 As Line = Port3.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000, ModelConnection.Directions.Outlet)
             ' Drain and flue ports get no pair and no running fluid, unlike the water ports.
-            Dim con = New ConnectionPort(Port:=c1, ModelConnection:=Port3, d:=ModelConnection.Directions.Outlet, ConnectionType:=ConnectionPort.ConnectionTypes.None, RunningFluids:=Nothing, color:=Drawing.Color.Green, Name:=Me.Name & " Port3")
+            Dim con = New ConnectionPort(Port:=c1, ModelConnection:=Port3, d:=ModelConnection.Directions.Outlet, ConnectionType:=ConnectionPort.ConnectionTypes.None, RunningFluids:=Nothing, color:=System.Drawing.Color.Green, Name:=Me.Name & " Port3")
             Return con
         End Get
     End Property
@@ -392,7 +392,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
     ReadOnly Property ConnectionPortFlueGasOutlet() As ConnectionPort
         Get
             Dim c1 As Line = Port4.GetVectorOnSurface(Center, 0, Length / 1000, Depth / 1000, Height / 1000, ModelConnection.Directions.Outlet)
-            Dim con = New ConnectionPort(Port:=c1, ModelConnection:=Port4, d:=ModelConnection.Directions.Outlet, ConnectionType:=ConnectionPort.ConnectionTypes.None, RunningFluids:=Nothing, color:=Drawing.Color.DarkGreen, Name:=Me.Name & " Port4")
+            Dim con = New ConnectionPort(Port:=c1, ModelConnection:=Port4, d:=ModelConnection.Directions.Outlet, ConnectionType:=ConnectionPort.ConnectionTypes.None, RunningFluids:=Nothing, color:=System.Drawing.Color.DarkGreen, Name:=Me.Name & " Port4")
             Return con
         End Get
     End Property
@@ -446,8 +446,8 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
 
     Function GetModel2DFigures(document As vdObjects.vdDocument, lengthUnit As Integer, selected As Boolean, sketchType As Sketcher2D.SketchType) As List(Of vdPrimaries.vdFigure)
         Dim figures As New List(Of vdPrimaries.vdFigure)
-        Dim pColor As Drawing.Color = Sketcher2D.GetProperPenColor2D(selected, sketchType)
-        Dim _brushColor As Drawing.Color = Sketcher2D.GetProperFillColor2D(selected, sketchType)
+        Dim pColor As System.Drawing.Color = Sketcher2D.GetProperPenColor2D(selected, sketchType)
+        Dim _brushColor As System.Drawing.Color = Sketcher2D.GetProperFillColor2D(selected, sketchType)
 
         Dim ControlBaseFace_Hor As New Polyline
 
@@ -464,7 +464,7 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
 
         Return figures
     End Function
-    Public Function GetModel3DFigures(document As vdObjects.vdDocument, pColor As Drawing.Color, LenUnit As Integer, RenderMode As Drawings.ViewTypes3D, CurveResolution As Integer, lAssemblyView As Boolean) As List(Of vdPrimaries.vdFigure)
+    Public Function GetModel3DFigures(document As vdObjects.vdDocument, pColor As System.Drawing.Color, LenUnit As Integer, RenderMode As Drawings.ViewTypes3D, CurveResolution As Integer, lAssemblyView As Boolean) As List(Of vdPrimaries.vdFigure)
         Dim figures As New List(Of vdPrimaries.vdFigure)
 
         Dim p0 As New Point(Me.Center)
@@ -499,10 +499,10 @@ Public Class HeatBoilerModel : Inherits VelmeMex.Products.Model
 
         ' Draw the Isencap Box
         Dim Ortho1 As Polyline = Geometry.Polyline.GetOrthogon(p0, BC2Length - 0.05, BC2Depth - 0.05)
-        figures.AddRange(CommonSketches.GetExtruded3DPolyline(document, Ortho1, 0.05, Drawing.Color.DarkRed, ExtrKind))
+        figures.AddRange(CommonSketches.GetExtruded3DPolyline(document, Ortho1, 0.05, System.Drawing.Color.DarkRed, ExtrKind))
 
         ' Draw the top-base cover top
-        figures.Add(CommonSketches.GetPolyfaceFromExtrusion(document, FilletedPolyline, 0.2, False, Drawing.Color.Gray))
+        figures.Add(CommonSketches.GetPolyfaceFromExtrusion(document, FilletedPolyline, 0.2, False, System.Drawing.Color.Gray))
 
         ' All four ports are rebuilt on each call from the current size and Center, so they follow
         ' any change made since the last drawing.

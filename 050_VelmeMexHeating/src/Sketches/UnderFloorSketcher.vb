@@ -32,7 +32,7 @@ Public Class UnderFloorSketcher
                 ' Color equality also compares known-colour state, so an opaque black built from
                 ' ARGB values is not equal to Color.Black; the name check catches that form too.
                 If f.PenColor.SystemColor = New System.Drawing.Color OrElse
-                f.PenColor.SystemColor = Drawing.Color.Black OrElse
+                f.PenColor.SystemColor = System.Drawing.Color.Black OrElse
                 f.PenColor.SystemColor.Name = "ff000000" Then
                     ' Default, black and ARGB-black pens are flagged as foreground.
                     f.PenColor.IsForGround = True

@@ -255,7 +255,7 @@ Namespace Tools
                 CType(pipe.Polyline.Vertexes(i), Geometry.Point).Z = underfloorCircuit.Elevation
             Next
 
-            pipe.Color = Drawing.Color.Red
+            pipe.Color = System.Drawing.Color.Red
             pipe.FilletRadius = 0.05
             undoableChanges.Add(Undo.UndoableChange.AddToList(pipe, Me.Building.Elements))
             pipeCount += 1
@@ -273,7 +273,7 @@ Namespace Tools
                 CType(pipe2.Polyline.Vertexes(i), Geometry.Point).Z = underfloorCircuit.Elevation
             Next
 
-            pipe2.Color = Drawing.Color.Blue
+            pipe2.Color = System.Drawing.Color.Blue
             pipe2.FilletRadius = 0.05
             undoableChanges.Add(Undo.UndoableChange.AddToList(pipe2, Me.Building.Elements))
 

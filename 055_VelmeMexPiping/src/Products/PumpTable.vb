@@ -189,24 +189,24 @@ Namespace Products
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ModelGroupProperties As Generic.List(Of VelmeMex.TSystem.Triple(Of String, String(), Drawing.Color))
+        Public Overrides ReadOnly Property ModelGroupProperties As Generic.List(Of VelmeMex.TSystem.Triple(Of String, String(), System.Drawing.Color))
             Get
-                Dim res As List(Of VelmeMex.TSystem.Triple(Of String, String(), Drawing.Color)) = MyBase.ModelGroupProperties
+                Dim res As List(Of VelmeMex.TSystem.Triple(Of String, String(), System.Drawing.Color)) = MyBase.ModelGroupProperties
                 Select Case Type
                     Case Types.FirePump
                         ' These inserts run in order, each one going directly after the previous,
                         ' so the groups appear in this sequence after the first base group. The
                         ' base list must hold at least one entry.
-                        res.Insert(1, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupMainPump", {"ImpellerDiameter", "MainPump_kW", "MainPump_HP"}, Drawing.Color.LightYellow))
-                        res.Insert(2, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupSuction", {"Port1.DNViewValue", "Port1.DNViewUnits"}, Drawing.Color.AntiqueWhite))
-                        res.Insert(3, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupDischarge", {"Port2.DNViewValue", "Port2.DNViewUnits"}, Drawing.Color.LightYellow))
-                        res.Insert(4, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupDimensions", {"DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "KG"}, Drawing.Color.AntiqueWhite))
+                        res.Insert(1, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupMainPump", {"ImpellerDiameter", "MainPump_kW", "MainPump_HP"}, System.Drawing.Color.LightYellow))
+                        res.Insert(2, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupSuction", {"Port1.DNViewValue", "Port1.DNViewUnits"}, System.Drawing.Color.AntiqueWhite))
+                        res.Insert(3, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupDischarge", {"Port2.DNViewValue", "Port2.DNViewUnits"}, System.Drawing.Color.LightYellow))
+                        res.Insert(4, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupDimensions", {"DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "KG"}, System.Drawing.Color.AntiqueWhite))
                     Case Else
                         ' The port and dimension columns share one group here, because these types
                         ' list only Port1.
-                        res.Insert(1, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupDimensions", {"Port1.DNViewValue", "Port1.DNViewUnits", "DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "KG"}, Drawing.Color.AntiqueWhite))
-                        res.Insert(2, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupConnectionBox", {"BOX_W", "BOX_H", "BOX_D"}, Drawing.Color.AntiqueWhite))
-                        res.Insert(3, New TSystem.Triple(Of String, String(), Drawing.Color)("GridGroupMotor", {"PHASES", "VOLTAGE", "FREQUENCY", "MOTOR_CAPACITOR"}, Drawing.Color.LightYellow))
+                        res.Insert(1, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupDimensions", {"Port1.DNViewValue", "Port1.DNViewUnits", "DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "KG"}, System.Drawing.Color.AntiqueWhite))
+                        res.Insert(2, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupConnectionBox", {"BOX_W", "BOX_H", "BOX_D"}, System.Drawing.Color.AntiqueWhite))
+                        res.Insert(3, New TSystem.Triple(Of String, String(), System.Drawing.Color)("GridGroupMotor", {"PHASES", "VOLTAGE", "FREQUENCY", "MOTOR_CAPACITOR"}, System.Drawing.Color.LightYellow))
                 End Select
                 Return res
             End Get

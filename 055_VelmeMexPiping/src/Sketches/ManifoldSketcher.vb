@@ -274,7 +274,7 @@ Namespace Sketches
 
                 ' Hand wheel and cap colours are fixed at blue, and meters, lockshields and air
                 ' vents are off. Only ManifoldShutOffValvesIndex is carried through.
-                MyList.AddRange(AddOutletPortsPlusAccessories(doc, Port2, NoOfDCWPorts, NoOfDCWPorts - NoOfMissingHotPorts, NoOfHeaders, MyColor, TypeOfManifold.SanitaryManifold, SupplyHeaderPosition, SecondaryPortDirection, Drawing.Color.Blue, Drawing.Color.Blue, False, False, ManifoldShutOffValvesIndex, ManifoldAirVentValve.None, L1, L2, L3, L4, L5, L6, L7, L9, L10, L12, CurveResolution, lAssemblyView))
+                MyList.AddRange(AddOutletPortsPlusAccessories(doc, Port2, NoOfDCWPorts, NoOfDCWPorts - NoOfMissingHotPorts, NoOfHeaders, MyColor, TypeOfManifold.SanitaryManifold, SupplyHeaderPosition, SecondaryPortDirection, System.Drawing.Color.Blue, System.Drawing.Color.Blue, False, False, ManifoldShutOffValvesIndex, ManifoldAirVentValve.None, L1, L2, L3, L4, L5, L6, L7, L9, L10, L12, CurveResolution, lAssemblyView))
 
                 Dim Mx As New VectorDraw.Geometry.Matrix
                 Mx.RotateZMatrix(-Math.PI / 2)
@@ -616,7 +616,7 @@ Namespace Sketches
         ''' </summary>
         Private Shared Function AddAirVentValvesPlusDrainCockPlusThermometer(ByVal doc As vdDocument,
                                                          Port1 As Products.ModelConnection,
-                                                         MyColor As Drawing.Color,
+                                                         MyColor As System.Drawing.Color,
                                                         ManifoldAirVentValvesIndex As ManifoldAirVentValve,
                                                          L0 As Double,
                                                          L1 As Double,
@@ -752,7 +752,7 @@ Namespace Sketches
         ''' all built along Z and then moved by PMatrix.
         ''' </summary>
         Private Shared Function SpareParts_ApartmentManifoldHeaderSquare(ByVal doc As vdDocument,
-                                                                         MyColor As Drawing.Color,
+                                                                         MyColor As System.Drawing.Color,
                                                       Port1 As ModelConnection,
                                                       L0 As Double, L1 As Double, L2 As Double,
                                                       PMatrix As VectorDraw.Geometry.Matrix,
@@ -814,7 +814,7 @@ Namespace Sketches
         ''' Round header with two flats, built along Z and then moved by PMatrix.
         ''' </summary>
         Private Shared Function SpareParts_ApartmentManifoldHeaderRoundWithFlats(ByVal doc As vdDocument,
-                                                                         MyColor As Drawing.Color,
+                                                                         MyColor As System.Drawing.Color,
                                                       Port1 As ModelConnection,
                                                       L0 As Double, L1 As Double, L2 As Double,
                                                       PMatrix As VectorDraw.Geometry.Matrix,
@@ -893,7 +893,7 @@ Namespace Sketches
         ''' Custom-made header whose ends depend on where the primary port is.
         ''' </summary>
         Private Shared Function SpareParts_CustomManifoldHeader(ByVal doc As vdDocument,
-                                                                MyColor As Drawing.Color,
+                                                                MyColor As System.Drawing.Color,
                                                                 PrimaryPortPosition As CustomManifoldPrimaryPortPosition,
                                                                 Port1 As ModelConnection,
                                                                 L0 As Double,
@@ -1013,7 +1013,7 @@ Namespace Sketches
         ''' Sanitary header with threaded ends and hex sections placed by port count.
         ''' </summary>
         Private Shared Function SpareParts_SanitaryManifoldHeader(ByVal doc As vdDocument,
-                                                                MyColor As Drawing.Color,
+                                                                MyColor As System.Drawing.Color,
                                                                 Port1 As ModelConnection,
                                                                 NoOfPorts As Integer,
                                                                 L0 As Double,
@@ -1128,11 +1128,11 @@ Namespace Sketches
             MyPolyline2.AddZ(L7 / 9)
             Dim MyPolyline3 As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0, 0, -1, -1), CurveResolution, 12.5 / 1000)
             MyPolyline3.AddZ(L7 / 3)
-            MyList.AddRange(Drawings.CommonSketches.GetFacesFromConnectingPolylines(doc, MyPolyline1, MyPolyline2, MyPolyline3, Drawing.Color.Red))
+            MyList.AddRange(Drawings.CommonSketches.GetFacesFromConnectingPolylines(doc, MyPolyline1, MyPolyline2, MyPolyline3, System.Drawing.Color.Red))
             Dim MyPolyline4 As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0, 0, -1, -1), CurveResolution, 7.5 / 1000)
             Dim VX05 As New VectorDraw.Geometry.Matrix
             VX05.TranslateMatrix(0, 0, (L7 / 3))
-            MyList.Add(Drawings.CommonSketches.GetPolyfaceFromExtrusion(doc, MyPolyline4, 2 * L7 / 3, True, Drawing.Color.AntiqueWhite, VX05))
+            MyList.Add(Drawings.CommonSketches.GetPolyfaceFromExtrusion(doc, MyPolyline4, 2 * L7 / 3, True, System.Drawing.Color.AntiqueWhite, VX05))
             ' Scale marks are drawn only at resolution 12 or above. There are five, at L7/3 + k ×
             ' L7/9 for k = 1 to 5; with L7 = 0.09 that is 0.04 to 0.08.
             If CurveResolution >= 12 Then
@@ -1150,7 +1150,7 @@ Namespace Sketches
                 For counter1 As Integer = 0 To 4
                     Dim VX04 As New VectorDraw.Geometry.Matrix
                     VX04.TranslateMatrix(0, 0, (L7 / 3 + (counter1 + 1) * L7 / 9))
-                    MyList.Add(Drawings.CommonSketches.GetPolyfaceFromExtrusion(doc, New Geometry.Polyline(False, P1, P2, P3, P4, P5), L01, True, Drawing.Color.Black, VX04))
+                    MyList.Add(Drawings.CommonSketches.GetPolyfaceFromExtrusion(doc, New Geometry.Polyline(False, P1, P2, P3, P4, P5), L01, True, System.Drawing.Color.Black, VX04))
                 Next
             End If
             MyList.ForEach(Sub(f) f.Transformby(PMatrix))
@@ -1194,7 +1194,7 @@ Namespace Sketches
         ''' Revolved port shifted by -L5 in Z, plus a 5 mm hex just below the origin. The assembly
         ''' view adds a second hex of size D2 at -L5.
         ''' </summary>
-        Public Shared Function SpareParts_ApartmentManifoldOutputPort(ByVal doc As vdDocument, MyColor As Drawing.Color,
+        Public Shared Function SpareParts_ApartmentManifoldOutputPort(ByVal doc As vdDocument, MyColor As System.Drawing.Color,
                                                                       Port2 As Products.ModelConnection,
                                                                       L5 As Double,
                                                                       PMatrix As VectorDraw.Geometry.Matrix,
@@ -1287,7 +1287,7 @@ Namespace Sketches
         ''' thread at the base.
         ''' </summary>
         Public Shared Function SpareParts_CustomManifoldOutletPort(ByVal doc As vdDocument,
-                                                                      MyColor As Drawing.Color,
+                                                                      MyColor As System.Drawing.Color,
                                                                       Secondaryportdirection As CustomManifoldSecondaryPortDirection,
                                                                      Port2 As Products.ModelConnection,
                                                                       L2 As Double,
@@ -1361,7 +1361,7 @@ Namespace Sketches
         ''' differs.
         ''' </summary>
         Public Shared Function SpareParts_CustomManifoldInletPort(ByVal doc As vdDocument,
-                                                                      MyColor As Drawing.Color,
+                                                                      MyColor As System.Drawing.Color,
                                                                       Secondaryportdirection As CustomManifoldSecondaryPortDirection,
                                                                      Port2 As Products.ModelConnection,
                                                                       L2 As Double,
@@ -1431,7 +1431,7 @@ Namespace Sketches
         ''' Male port shifted by -L5 in Z; with lShutOffValves it also gets a stem and hand wheel
         ''' tilted 30° about Y.
         ''' </summary>
-        Public Shared Function SpareParts_SanitaryManifoldOutletPort(ByVal doc As vdDocument, MyColor As Drawing.Color, HandWheelColor As Drawing.Color, Port2 As Products.ModelConnection,
+        Public Shared Function SpareParts_SanitaryManifoldOutletPort(ByVal doc As vdDocument, MyColor As System.Drawing.Color, HandWheelColor As System.Drawing.Color, Port2 As Products.ModelConnection,
                                                                      L2 As Double, L5 As Double, L6 As Double, lShutOffValves As Boolean,
                                                                      PMatrix As VectorDraw.Geometry.Matrix, ByVal CurveResolution As Integer, lAssemblyView As Boolean) As List(Of vdFigure)
 
@@ -1501,8 +1501,8 @@ Namespace Sketches
         ''' drain cock, handle and thermometer on side stubs.
         ''' </summary>
         Public Shared Function SpareParts_ManifoldMultiFunctionValve(ByVal doc As vdDocument,
-                                                                         MyColor As Drawing.Color,
-                                                                     ButterFlyColor As Drawing.Color,
+                                                                         MyColor As System.Drawing.Color,
+                                                                     ButterFlyColor As System.Drawing.Color,
                                                       Port1 As ModelConnection,
                                                       L0 As Double, L1 As Double, L2 As Double, L3 As Double, L4 As Double, L5 As Double, L6 As Double, L7 As Double, L8 As Double, L9 As Double, L10 As Double,
                                                       PMatrix As VectorDraw.Geometry.Matrix,
@@ -1622,7 +1622,7 @@ Namespace Sketches
             Dim VX04 As New VectorDraw.Geometry.Matrix
             VX04.RotateXMatrix(-Math.PI / 2)
             VX04.TranslateMatrix(0, L0 - L8 - 0.002, 0)
-            MyList.Add(Products.Sketches.PipeAccessorySketches.SpareParts_SelfSealingGasket(doc, T21, D1, 0.002, Drawing.Color.Black, CurveResolution, VX04))
+            MyList.Add(Products.Sketches.PipeAccessorySketches.SpareParts_SelfSealingGasket(doc, T21, D1, 0.002, System.Drawing.Color.Black, CurveResolution, VX04))
 
             Dim MyPolyline1 As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0, 0, -1, -1), CurveResolution, 12.5 / 1000)
             Dim VX05 As New VectorDraw.Geometry.Matrix

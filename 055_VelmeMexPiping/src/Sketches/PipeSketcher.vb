@@ -19,9 +19,9 @@ Imports VectorDraw.Professional.vdPrimaries
 Namespace Sketches
 Public Class PipeSketcher
 
-    Private Shared Green As Drawing.Color = Drawing.Color.FromArgb(0, 255, 0)
+    Private Shared Green As System.Drawing.Color = System.Drawing.Color.FromArgb(0, 255, 0)
 
-    Public Shared Function GetElevatedLineSegmentFigure(ByVal doc As vdDocument, ByVal line As Line, ByVal CurrentFloor As Floor, ByVal color As Drawing.Color, ByVal fillColor As Drawing.Color, Optional ByVal lineweight As VdConstLineWeight = Nothing, Optional ByVal circleRadius As Double = 0.02) As List(Of vdFigure)
+    Public Shared Function GetElevatedLineSegmentFigure(ByVal doc As vdDocument, ByVal line As Line, ByVal CurrentFloor As Floor, ByVal color As System.Drawing.Color, ByVal fillColor As System.Drawing.Color, Optional ByVal lineweight As VdConstLineWeight = Nothing, Optional ByVal circleRadius As Double = 0.02) As List(Of vdFigure)
         ' Elevations are rounded to 5 decimals before every floor comparison so tiny
         ' floating-point differences don't move a riser to the wrong case.
         Dim res As Integer = 5
@@ -130,7 +130,7 @@ Public Class PipeSketcher
     ''' side, both meeting at ToPoint. For a 0.03 line the barbs start 0.021 along and 0.009 off the
     ''' shaft.
     ''' </summary>
-    Private Shared Function GetArrow(ByVal doc As vdDocument, ByVal line As Line, ByVal color As Drawing.Color, Optional penWidth As Double = Nothing, Optional lineWeight As VdConstLineWeight = Nothing) As List(Of vdFigure)
+    Private Shared Function GetArrow(ByVal doc As vdDocument, ByVal line As Line, ByVal color As System.Drawing.Color, Optional penWidth As Double = Nothing, Optional lineWeight As VdConstLineWeight = Nothing) As List(Of vdFigure)
         Dim figs As New List(Of vdFigure)
         figs.Add(line.ToVdline(doc, color, lineWeight))
         figs.Item(figs.Count - 1).PenWidth = penWidth
@@ -150,7 +150,7 @@ Public Class PipeSketcher
     ''' Ticks are drawn across each connection, perpendicular to the direction from the insertion
     ''' point. With fittingOff 0.08 each tick reaches 0.02 to either side of the point.
     ''' </summary>
-    Public Shared Function GetFittingFigures(ByVal doc As vdDocument, ByVal insertionPoint As Point, ByVal connectionPoints As IList(Of Point), ByVal pColor As Drawing.Color, ByVal fittingOff As Double, Optional ByVal lineweight As VdConstLineWeight = Nothing) As List(Of vdFigure)
+    Public Shared Function GetFittingFigures(ByVal doc As vdDocument, ByVal insertionPoint As Point, ByVal connectionPoints As IList(Of Point), ByVal pColor As System.Drawing.Color, ByVal fittingOff As Double, Optional ByVal lineweight As VdConstLineWeight = Nothing) As List(Of vdFigure)
         Dim tickSize As Double = fittingOff / 4
         Dim figs As New List(Of vdFigure)
         For Each p As Point In connectionPoints
@@ -183,9 +183,9 @@ Public Class PipeSketcher
     End Function
 
     Public Shared Function GetFitting2DSkectch(ByVal doc As vdDocument, ByVal fitting As PipeFitting, ByVal selected As Boolean, ByVal sketchType As Sketcher2D.SketchType) As Sketch
-        Dim color As Drawing.Color = If(selected, Green, fitting.Color)
+        Dim color As System.Drawing.Color = If(selected, Green, fitting.Color)
         ' The Others sketch type overrides even the selection colour.
-        If sketchType = Sketcher2D.SketchType.Others Then color = Drawing.Color.LightGray
+        If sketchType = Sketcher2D.SketchType.Others Then color = System.Drawing.Color.LightGray
         Dim figs As New List(Of vdFigure)
         figs.AddRange(GetFittingFigures(doc, fitting.Point, fitting.ConnectedPoints2D, color, fitting.ConnectionOffset2D))
         If fitting.Floor.Building.ViewSettings.DebugBoundingBoxes Then
@@ -193,7 +193,7 @@ Public Class PipeSketcher
             ' the current shape.
             fitting.UpdateGeometry()
             Dim bBoxP As Polyline = fitting.BoundingBox.ToPolyline
-            Dim bBoxVdPl As vdPolyline = bBoxP.ToVdPolyline(doc, Drawing.Color.Red)
+            Dim bBoxVdPl As vdPolyline = bBoxP.ToVdPolyline(doc, System.Drawing.Color.Red)
             bBoxVdPl.Label = "099"
             figs.Add(bBoxVdPl)
         End If
@@ -213,15 +213,15 @@ Public Class PipeSketcher
 
     Public Shared Function GetPipe2DSketch(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal selected As Boolean, units As Global.VelmeMex.Units, ByVal sketchType As Sketcher2D.SketchType, pipe_settings As PipeSettings) As Sketch
         Dim figs As New List(Of vdFigure)
-        Dim color As Drawing.Color = If(selected, Green, pipe.Color)
-        Dim fillColor As Drawing.Color = If(selected, Green, Drawing.Color.LightGray)
+        Dim color As System.Drawing.Color = If(selected, Green, pipe.Color)
+        Dim fillColor As System.Drawing.Color = If(selected, Green, System.Drawing.Color.LightGray)
 
         If selected Then
             figs.AddRange(GetSelectedPipeExtraFigures(doc, pipe))
         End If
         ' This override comes after the selection extras are made, so those keep their magenta and
         ' red. The fill colour is not affected.
-        If sketchType = Sketcher2D.SketchType.Others Then color = Drawing.Color.LightGray
+        If sketchType = Sketcher2D.SketchType.Others Then color = System.Drawing.Color.LightGray
         ' The full pipe line and flow marks appear only on the active floor. Riser symbols are
         ' made for every floor.
         If pipe.Floor Is pipe.Floor.Building.ActiveFloor Then figs.AddRange(GetPipeActiveFloorFigures(doc, pipe, color, units))
@@ -229,7 +229,7 @@ Public Class PipeSketcher
         'should show the tags only for Horizontal Rigid and Flexible Pipes
         If ShouldSketchPipeTag(pipe, pipe_settings) Then
             Dim tSize As Double = pipe.TagTextHeight
-            Dim tColor As Drawing.Color = If(selected, Green, pipe.TagTextColor)
+            Dim tColor As System.Drawing.Color = If(selected, Green, pipe.TagTextColor)
             ' In project-wide mode the project tag height and colour replace the pipe's own
             ' values.
             If pipe_settings.PipeRouteTagEnum = PipeSettings.ProjectShowPipeRouteTag.ToAllPipeRoutes Then
@@ -272,8 +272,8 @@ Public Class PipeSketcher
             Dim circle As vdCircle = New vdCircle(doc, CType(pl.Vertexes.Item(pipe.ActiveVertex), VelmeMex.Geometry.Point).TogPoint, 0.08) With {
                 .HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(VdConstFill.VdFillModeSolid)
             }
-            circle.HatchProperties.FillColor.AlphaBlending = 180 : circle.HatchProperties.FillColor.SystemColor = Drawing.Color.Red
-            circle.PenColor.SystemColor = Drawing.Color.Red
+            circle.HatchProperties.FillColor.AlphaBlending = 180 : circle.HatchProperties.FillColor.SystemColor = System.Drawing.Color.Red
+            circle.PenColor.SystemColor = System.Drawing.Color.Red
             figs.Add(circle)
             ' The vertex marker is consumed here: resetting to -1 means it shows only in this one
             ' sketch.
@@ -286,22 +286,22 @@ Public Class PipeSketcher
             If Not p.HasVerticalSegment Then
                 Dim pl As Polyline = p.GetFinalPolyline2D()
                 pl.IsClosed = False
-                figs.Add(pl.ToVdPolyline(doc, Drawing.Color.Magenta, VdConstLineWeight.LW_80))
+                figs.Add(pl.ToVdPolyline(doc, System.Drawing.Color.Magenta, VdConstLineWeight.LW_80))
             Else
                 ' Risers of the other pipes are judged against the selected pipe's floor, with a
                 ' circle of half dTotalU.
                 figs.AddRange(GetElevatedLineSegmentFigure(doc, p.GetFinalPolyline2D.FirstSegment,
-                                                           pipe.Floor, Drawing.Color.Magenta, Drawing.Color.Magenta, VdConstLineWeight.LW_80, pipe.dTotalU / 2))
+                                                           pipe.Floor, System.Drawing.Color.Magenta, System.Drawing.Color.Magenta, VdConstLineWeight.LW_80, pipe.dTotalU / 2))
             End If
         Next
 
         For Each fitting As PipeFitting In pipe.PipeRoute.Fittings
-            figs.AddRange(GetFittingFigures(doc, fitting.Point, fitting.ConnectedPoints2D, Drawing.Color.Magenta, fitting.ConnectionOffset2D, VdConstLineWeight.LW_80))
+            figs.AddRange(GetFittingFigures(doc, fitting.Point, fitting.ConnectedPoints2D, System.Drawing.Color.Magenta, fitting.ConnectionOffset2D, VdConstLineWeight.LW_80))
         Next
         Return figs
     End Function
 
-    Private Shared Function GetPipeActiveFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As Drawing.Color, units As Global.VelmeMex.Units) As IEnumerable(Of vdFigure)
+    Private Shared Function GetPipeActiveFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As System.Drawing.Color, units As Global.VelmeMex.Units) As IEnumerable(Of vdFigure)
         Dim figs As New List(Of vdFigure)
 
         Dim pLine As Polyline = pipe.GetFinalPolyline2D()
@@ -320,7 +320,7 @@ Public Class PipeSketcher
         Sketcher2D.SetDrawOrder(figs(figs.Count - 1), "012")
 
         If pipe.Floor.Building.ViewSettings.DebugBoundingBoxes Then
-            Dim bBox As vdPolyline = pipe.BoundingBox.ToPolyline.ToVdPolyline(doc, Drawing.Color.Red)
+            Dim bBox As vdPolyline = pipe.BoundingBox.ToPolyline.ToVdPolyline(doc, System.Drawing.Color.Red)
             bBox.Label = "099"
             figs.Add(bBox)
         End If
@@ -328,7 +328,7 @@ Public Class PipeSketcher
         Return figs
     End Function
 
-    Private Shared Function GetFlowTrianglesFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As Drawing.Color) As IEnumerable(Of vdFigure)
+    Private Shared Function GetFlowTrianglesFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As System.Drawing.Color) As IEnumerable(Of vdFigure)
         ' Triangles sit 0.015 plus the pen width off the line, e.g. pen width 0.01 gives 0.025.
         Dim offset As Double = 0.015 + pipe.PenWidth
         Dim pLine As Polyline = pipe.Polyline
@@ -339,7 +339,7 @@ Public Class PipeSketcher
         Return segments.Select(Function(ls) VelmeMex.Drawings.CommonSketches.GetFlowTriangleFigure(doc, ls, pipeColor, offset))
     End Function
 
-    Private Shared Function GetPipeOtherFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As Drawing.Color, ByVal fillColor As Drawing.Color) As IEnumerable(Of vdFigure)
+    Private Shared Function GetPipeOtherFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As System.Drawing.Color, ByVal fillColor As System.Drawing.Color) As IEnumerable(Of vdFigure)
         Dim figs As New List(Of vdFigure)
         Dim pipLine As New Polyline(pipe.Polyline)
         ' Floor elevation is added so segment Z values can be compared with floor elevations in
@@ -363,9 +363,9 @@ Public Class PipeSketcher
     ''' through the ByRef arguments. For plain pipe it returns nothing and leaves those arguments as
     ''' the caller set them, so AnyOffset &gt; 0 is the caller's signal.
     ''' </summary>
-    Public Shared Function GetFlexiblePipeEdgesAnyDetail(ByVal doc As vdDocument, ByVal flexpipe As ConnectionPipe, ByVal pPlainPipeColor As Drawing.Color, ByVal resolution As Integer,
+    Public Shared Function GetFlexiblePipeEdgesAnyDetail(ByVal doc As vdDocument, ByVal flexpipe As ConnectionPipe, ByVal pPlainPipeColor As System.Drawing.Color, ByVal resolution As Integer,
                                                          ByRef AnyInsulationThickness As Double, ByRef AnyCorrugationThickness As Double,
-                                                         ByRef AnyOffset As Double, ByRef pipeFinalColor As Drawing.Color) As List(Of vdFigure)
+                                                         ByRef AnyOffset As Double, ByRef pipeFinalColor As System.Drawing.Color) As List(Of vdFigure)
         Dim figs As New List(Of vdFigure)
         If flexpipe.PipeRoute.ModelTable.IsPreInsulation And Not flexpipe.PipeRoute.ModelTable.IsCorrugatedPipe Then
             'means we have a preinsulated pipe and not a corrugated
@@ -435,15 +435,15 @@ Public Class PipeSketcher
         ' in millimetres. The minimum hatch length 0.005 m is converted the same way.
         Dim fillet As Double = Global.VelmeMex.Units.UnitConverter.Convert(pipe.FilletRadius, Units.Length.meter, pipe.Floor.Building.LengthUnit)
         Dim DefaultPipeHatchMinLengthPercent As Double = Global.VelmeMex.Units.UnitConverter.Convert(0.005, Units.Length.meter, pipe.Project.Building.LengthUnit)
-        Dim PipeColor As Drawing.Color = If(selected, Green, VelmeMex.Piping.Sketches.PipeSketcher.GetPipeColor(pipe.PipeRoute, pipe.PipeFluid))
+        Dim PipeColor As System.Drawing.Color = If(selected, Green, VelmeMex.Piping.Sketches.PipeSketcher.GetPipeColor(pipe.PipeRoute, pipe.PipeFluid))
 
-        Dim PlainPipeColor As Drawing.Color = PipeColor
+        Dim PlainPipeColor As System.Drawing.Color = PipeColor
 
         Dim DiaOuter As Double = pipe.d1U 'always with insulation if any...
         Dim InsulationThickness As Double = 0
         Dim anyCorrugationThickness As Double = 0
         Dim anyOffset As Double = 0
-        Dim pipeFinalColor As Drawing.Color = PipeColor
+        Dim pipeFinalColor As System.Drawing.Color = PipeColor
         If pipe.IsFlexible Then 'preInsulation 'corrugation 'offset?
             lst.AddRange(GetFlexiblePipeEdgesAnyDetail(doc, pipe, PlainPipeColor, resolution,
                                                                InsulationThickness, anyCorrugationThickness, anyOffset, pipeFinalColor))
@@ -462,7 +462,7 @@ Public Class PipeSketcher
 
         Try
             If IncludeOUTLINE_convexHull Then
-                lst.Add(pLine.ToVdPolyline(doc, Drawing.Color.Black, VdConstLineWeight.LW_50))
+                lst.Add(pLine.ToVdPolyline(doc, System.Drawing.Color.Black, VdConstLineWeight.LW_50))
             End If
             If pipe.SimplifiedSketching Then
                 Dim pComplete As vdPolyline = pLine.ToVdPolyline(doc, PipeColor, VdConstLineWeight.LW_0)
@@ -491,8 +491,8 @@ Public Class PipeSketcher
         Return New Sketch(pipe, lst)
     End Function
 
-    Public Shared Function GetPipeColor(ByVal pipeRoute As PipeRoute, ByVal pipefluid As PipeRunningFluid) As Drawing.Color
-        Dim c As Drawing.Color = System.Drawing.Color.YellowGreen
+    Public Shared Function GetPipeColor(ByVal pipeRoute As PipeRoute, ByVal pipefluid As PipeRunningFluid) As System.Drawing.Color
+        Dim c As System.Drawing.Color = System.Drawing.Color.YellowGreen
         With pipeRoute.Project.PipeSettings
             Select Case .RigidPipe3DColor
                 Case PipeSettings.ColorOfRigid3DPipes.PipePhysicalColor
@@ -521,7 +521,7 @@ Public Class PipeSketcher
     ''' Fillets the path, then sweeps a circle along each resulting segment as its own polyface. A
     ''' resolution of 0 returns the filleted polyline as a wire.
     ''' </summary>
-    Public Shared Function GetPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As Drawing.Color, Optional ByVal CylinderResolution As Integer = 6, Optional ByVal MinFilletSegmentLength As Double = Nothing) As List(Of vdFigure)
+    Public Shared Function GetPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color, Optional ByVal CylinderResolution As Integer = 6, Optional ByVal MinFilletSegmentLength As Double = Nothing) As List(Of vdFigure)
         Dim list As New List(Of vdFigure)
         Dim mitersList As New List(Of vdFigure)
         Dim pp As Polyline = polyline.GetFilletedPolyline(FilletRadius, CylinderResolution, doc, mitersList, MinFilletSegmentLength)
@@ -562,18 +562,18 @@ Public Class PipeSketcher
     ''' Splits the path into level runs and vertical runs, sweeps the level runs, extrudes vertical
     ''' runs as n-gon prisms and puts a quarter-torus elbow at each level-to-vertical joint.
     ''' </summary>
-    Public Shared Function GetPipe3DFigures_OLD(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As Drawing.Color,
+    Public Shared Function GetPipe3DFigures_OLD(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color,
                                                 Optional ByVal NrOfFaces As Integer = 10, Optional ByVal Penwidth As Double = Nothing) As List(Of vdFigure)
         Dim list As New List(Of vdFigure)
         Dim segments As List(Of PipeSegment) = GetPipeSegments(polyline, FilletRadius)
         If Debugger.IsAttached Then
             Dim pface As New vdPolyface(doc)
             pface.CreateSphere((polyline.Points(0)).TogPoint, PipeDiameter / 2, 6, 6)
-            pface.PenColor.SystemColor = Drawing.Color.Black
+            pface.PenColor.SystemColor = System.Drawing.Color.Black
             list.Add(pface)
             pface = New vdPolyface(doc)
             pface.CreateSphere((polyline.Points(polyline.Points.Count - 1)).TogPoint, PipeDiameter / 2, 6, 6)
-            pface.PenColor.SystemColor = Drawing.Color.Black
+            pface.PenColor.SystemColor = System.Drawing.Color.Black
             list.Add(pface)
         End If
 
@@ -629,7 +629,7 @@ Public Class PipeSketcher
         Return list
     End Function
 
-    Private Shared Function GetSameZPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As Drawing.Color,
+    Private Shared Function GetSameZPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color,
                                            Optional ByVal CylinderResolution As Integer = 10, Optional ByVal Penwidth As Double = Nothing) As vdFigure
         Dim p1 As New Polyline(polyline)
         ' Repeated vertexes are dropped before filleting.
@@ -656,7 +656,7 @@ Public Class PipeSketcher
         End If
     End Function
 
-    Private Shared Function GetPipeAngleFitting_NotUsed(ByVal document As vdDocument, ByVal Radius As Double, ByVal PipeDiameter As Double, ByVal Color As Drawing.Color, ByVal type As FittingType,
+    Private Shared Function GetPipeAngleFitting_NotUsed(ByVal document As vdDocument, ByVal Radius As Double, ByVal PipeDiameter As Double, ByVal Color As System.Drawing.Color, ByVal type As FittingType,
                                                ByVal ConnectionPoint As Geometry.Point, ByVal ConnectionPointType As ConnectionPointTypes, ByVal Angle_z As Double, ByVal NrOfFaces As Integer) As List(Of vdFigure)
 
         Dim CrossSectionPolyline As Polyline = Polyline.GetNGon(New Geometry.Point(-Radius, 0, 0), NrOfFaces, PipeDiameter / 2)
@@ -665,7 +665,7 @@ Public Class PipeSketcher
         circ.setDocumentDefaults()
         circ.Center = New VectorDraw.Geometry.gPoint(-Radius, 0)
         circ.Radius = PipeDiameter
-        circ.PenColor.SystemColor = Drawing.Color.Green
+        circ.PenColor.SystemColor = System.Drawing.Color.Green
         Dim displayedFigures As New List(Of vdFigure)
         Dim l As New List(Of vdPolyline)
         For i As Integer = 0 To 4
@@ -681,7 +681,7 @@ Public Class PipeSketcher
         mRot.RotateYMatrix(Math.PI / 2)
         Dim circ2 As vdCircle = circ.Clone(document)
         circ2.Transformby(mRot)
-        circ2.PenColor.SystemColor = Drawing.Color.Red
+        circ2.PenColor.SystemColor = System.Drawing.Color.Red
         Dim displayedFigures2 As New List(Of vdFigure)
         For i As Integer = 0 To l.Count - 2
             For j As Integer = 0 To l(i).VertexList.Count - 1
@@ -756,7 +756,7 @@ Public Class PipeSketcher
         Public Previous As PipeSegment
         Public Next_ As PipeSegment
         Public MustOverride ReadOnly Property Z As Double
-        Public MustOverride Function ToVdFigure(ByVal doc As vdDocument, ByVal Color As Drawing.Color) As vdFigure
+        Public MustOverride Function ToVdFigure(ByVal doc As vdDocument, ByVal Color As System.Drawing.Color) As vdFigure
         Public ReadOnly Property HasPrevious As Boolean
             Get
                 Return Not Previous Is Nothing
@@ -829,7 +829,7 @@ Public Class PipeSketcher
                 Return (Top.Z + Bottom.Z) / 2
             End Get
         End Property
-        Public Overrides Function ToVdFigure(ByVal doc As vdDocument, ByVal Color As Drawing.Color) As vdFigure
+        Public Overrides Function ToVdFigure(ByVal doc As vdDocument, ByVal Color As System.Drawing.Color) As vdFigure
             Dim l As New Geometry.Line(Top, Bottom, "")
             Return l.ToVdline(doc, Color, VdConstLineWeight.LW_100)
         End Function
@@ -873,7 +873,7 @@ Public Class PipeSketcher
                 Return CType(Polyline.Vertexes(Polyline.Vertexes.Count - 1), Geometry.Vertex)
             End Get
         End Property
-        Public Overrides Function ToVdFigure(ByVal doc As vdDocument, ByVal Color As Drawing.Color) As vdFigure
+        Public Overrides Function ToVdFigure(ByVal doc As vdDocument, ByVal Color As System.Drawing.Color) As vdFigure
             Return Polyline.ToVdPolyline(doc, Color, VdConstLineWeight.LW_100)
         End Function
     End Class
@@ -1040,11 +1040,11 @@ Public Class PipeSketcher
         Dim colorForArrow As System.Drawing.Color
         Select Case pipe.PipeFluid
             Case PipeRunningFluid.HeatingWaterSupply
-                colorForArrow = Drawing.Color.Red
+                colorForArrow = System.Drawing.Color.Red
             Case PipeRunningFluid.HeatingWaterReturn
-                colorForArrow = Drawing.Color.Blue
+                colorForArrow = System.Drawing.Color.Blue
             Case Else
-                colorForArrow = Drawing.Color.Gray
+                colorForArrow = System.Drawing.Color.Gray
         End Select
 
         If AddDirectionArrows Then
@@ -1082,7 +1082,7 @@ Public Class PipeSketcher
 #End Region
 
     Public Shared Function GetConnectionVectorFigs2D(ByVal doc As vdDocument, ByVal vector As Line, ByVal lenUnit As Integer,
-                                                     ByVal color As Drawing.Color, ByVal isInlet As Boolean) As List(Of vdFigure)
+                                                     ByVal color As System.Drawing.Color, ByVal isInlet As Boolean) As List(Of vdFigure)
 
         Dim figs As New List(Of vdFigure)
         Dim flechSize As Double = Global.VelmeMex.Units.ConvertFromBaseUnit(0.006, lenUnit)
@@ -1123,12 +1123,12 @@ Public Class PipeSketcher
         p.Vertexes.Add(New Geometry.Vertex(0, 0, 0.8))
         p.Vertexes.Add(New Geometry.Vertex(0, 0, 0.4))
         p.Vertexes.Add(New Geometry.Vertex(-0.4, 0, 0.4))
-        Dim v As vdPolyline = p.ToVdPolyline(doc, Drawing.Color.Green)
+        Dim v As vdPolyline = p.ToVdPolyline(doc, System.Drawing.Color.Green)
         doc.Model.Entities.AddItem(v)
         Dim segments As List(Of PipeSegment) = GetPipeSegments(p, 0.10)
 
         For Each s As PipeSegment In segments
-            doc.Model.Entities.AddItem(s.ToVdFigure(doc, Drawing.Color.Blue))
+            doc.Model.Entities.AddItem(s.ToVdFigure(doc, System.Drawing.Color.Blue))
         Next
         doc.ZoomExtents() : doc.Redraw(True)
     End Sub

@@ -811,9 +811,9 @@ Public Class frmElementAccessories
 			e.Row.Cells("UNBOUND_Image").Value = GetImage($"Accessories\{pat.Table.Image}")
 		End If
 		If pat.DetailSizing = Sizing.Auto Then
-			e.Row.Cells("Model").Appearance.ForeColor = Drawing.Color.Blue
+			e.Row.Cells("Model").Appearance.ForeColor = System.Drawing.Color.Blue
 		Else
-			e.Row.Cells("Model").Appearance.ForeColor = Drawing.Color.Red
+			e.Row.Cells("Model").Appearance.ForeColor = System.Drawing.Color.Red
 		End If
 	End Sub
 

@@ -666,11 +666,11 @@ Namespace Tools.ThermalBridges
 
             If point.ResultingBridge IsNot Nothing Then
                 figures.Add(
-                        point.ResultingBridge.ToLine.ToVdline(Document, Drawing.Color.Blue, VdConstLineWeight.LW_200, Nothing, "", Nothing)
+                        point.ResultingBridge.ToLine.ToVdline(Document, System.Drawing.Color.Blue, VdConstLineWeight.LW_200, Nothing, "", Nothing)
                         )
             ElseIf point.SnapLine IsNot Nothing _
             AndAlso point.IsValid Then
-                figures.AddRange(ActionDrawFigures.GetSnapToPointFigures(Document, point.TogPoint, Drawing.Color.Blue))
+                figures.AddRange(ActionDrawFigures.GetSnapToPointFigures(Document, point.TogPoint, System.Drawing.Color.Blue))
             End If
 
             Return figures.ToArray
@@ -975,7 +975,7 @@ Namespace Tools.ThermalBridges
             Dim displaced = bridge.ToLine.GetDisplaced(mouseDownPoint, toPoint)
 
             Return ({
-                displaced.ToVdline(vd.BaseControl.ActiveDocument, Drawing.Color.Blue, VdConstLineWeight.LW_200, Nothing, "", Nothing)}) _
+                displaced.ToVdline(vd.BaseControl.ActiveDocument, System.Drawing.Color.Blue, VdConstLineWeight.LW_200, Nothing, "", Nothing)}) _
                 .Cast(Of vdFigure).ToList
         End Function
 

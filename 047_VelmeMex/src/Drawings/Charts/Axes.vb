@@ -59,7 +59,7 @@ Namespace Drawings.Charts
                      Optional ByVal sYAxisLabel As String = "Y axis", Optional ByVal nYMin As Double = 0.0, Optional ByVal nYMax As Double = 100.0,
                      Optional ByVal nNrOfYAxisIndicators As Int32 = 10, Optional ByVal sYAxisValuesNumberFormat As String = "N0",
                      Optional ByVal lShowYAxisLines As Boolean = False,
-                     Optional ByVal cPenColor As Drawing.Color = Nothing, Optional ByVal nPenWidth As Single = 0.0,
+                     Optional ByVal cPenColor As System.Drawing.Color = Nothing, Optional ByVal nPenWidth As Single = 0.0,
                      Optional ByVal nAxesValuesTextHeight As Double = 5.0, Optional ByVal nAxesLabelsTextHeight As Double = 10.0,
                      Optional ByVal nTextPadding As Double = 5.0, Optional ByVal nXAxisNumbersAngle As XAxisNumbersAngles = XAxisNumbersAngles.Horizontal,
                      Optional ByVal limitPolyline As Geometry.Polyline = Nothing)

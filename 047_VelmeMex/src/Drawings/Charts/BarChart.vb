@@ -14,7 +14,7 @@ Namespace Drawings.Charts
                      Optional ByVal nNrOfXAxisIndicators As Int32 = 10, Optional ByVal sXAxisValuesNumberFormat As String = "N0",
                      Optional ByVal sYAxisLabel As String = "Y axis", Optional ByVal nYMin As Double = 0.0, Optional ByVal nYMax As Double = 100.0,
                      Optional ByVal nNrOfYAxisIndicators As Int32 = 10, Optional ByVal sYAxisValuesNumberFormat As String = "N0",
-                     Optional ByVal cAxesPenColor As Drawing.Color = Nothing, Optional ByVal nAxesPenWidth As Single = 0.0,
+                     Optional ByVal cAxesPenColor As System.Drawing.Color = Nothing, Optional ByVal nAxesPenWidth As Single = 0.0,
                      Optional ByVal nAxesValuesTextHeight As Double = 5.0, Optional ByVal nAxesLabelsTextHeight As Double = 10.0,
                      Optional ByVal nTextPadding As Double = 5.0,
                      Optional ByVal nTitleHeight As Double = 5.0)
@@ -38,10 +38,10 @@ Namespace Drawings.Charts
 
       Public Sub AddPolyline(ByVal DataPolyline As Geometry.Polyline,
                              Optional ByVal Label As String = "",
-                             Optional ByVal cPenColor As Drawing.Color = Nothing,
+                             Optional ByVal cPenColor As System.Drawing.Color = Nothing,
                              Optional ByVal LineType As Constants.LineTypes = Constants.LineTypes.SOLID, Optional ByVal PenWidth As Double = 0.0,
                              Optional ByVal FillPattern As Element.FillPatterns = Element.FillPatterns.None,
-                             Optional ByVal FillColor As Drawing.Color = Nothing,
+                             Optional ByVal FillColor As System.Drawing.Color = Nothing,
                              Optional ByVal lGetFirstUnusedColor As Boolean = True)
          ' While lGetFirstUnusedColor keeps its default True, cPenColor is ignored; pass False to
          ' keep a chosen colour.
@@ -55,11 +55,11 @@ Namespace Drawings.Charts
       ''' already in use.
       ''' </summary>
       Private Function GetFirstUnusedColor() As System.Drawing.Color
-         Dim ColorList As New List(Of System.Drawing.Color) From {Drawing.Color.Red, Drawing.Color.Green, Drawing.Color.Blue,
-                                                                  Drawing.Color.Cyan, Drawing.Color.Brown, Drawing.Color.Magenta,
-                                                                  Drawing.Color.Yellow}
+         Dim ColorList As New List(Of System.Drawing.Color) From {System.Drawing.Color.Red, System.Drawing.Color.Green, System.Drawing.Color.Blue,
+                                                                  System.Drawing.Color.Cyan, System.Drawing.Color.Brown, System.Drawing.Color.Magenta,
+                                                                  System.Drawing.Color.Yellow}
 
-         For Each c As Drawing.Color In ColorList
+         For Each c As System.Drawing.Color In ColorList
             If ColorIsUsed(c) = False Then Return c
          Next
 
@@ -84,7 +84,7 @@ Namespace Drawings.Charts
       End Function
 
 
-      Private Function GetRandomColor() As Drawing.Color
+      Private Function GetRandomColor() As System.Drawing.Color
          ' Rnd returns values in [0, 1), so each component is 0 to 254. FromArgb with three
          ' arguments makes the colour fully opaque.
          Dim r As Int32 = CInt(Int(255 * Rnd()))
@@ -122,9 +122,9 @@ Namespace Drawings.Charts
                                                         New Point(2013.0, 297.0)})
 
          ' Add polylines.
-         c.AddPolyline(s1, "Revenue", Drawing.Color.Red, Constants.LineTypes.DASHED, 1.0)
-         c.AddPolyline(s2, "Expenses", Drawing.Color.Blue, Constants.LineTypes.SOLID, 0.2)
-         c.AddPolyline(s3, "Equity", Drawing.Color.Green, Constants.LineTypes.DOT, 0.8)
+         c.AddPolyline(s1, "Revenue", System.Drawing.Color.Red, Constants.LineTypes.DASHED, 1.0)
+         c.AddPolyline(s2, "Expenses", System.Drawing.Color.Blue, Constants.LineTypes.SOLID, 0.2)
+         c.AddPolyline(s3, "Equity", System.Drawing.Color.Green, Constants.LineTypes.DOT, 0.8)
 
          Return c
       End Function

@@ -16,7 +16,7 @@ Namespace Drawings.Charts
       Protected _PenColor As System.Drawing.Color = Nothing
       Protected _LineType As Constants.LineTypes
       Protected _LineWeight As VectorDraw.Professional.Constants.VdConstLineWeight
-      Protected _FillColor As Drawing.Color
+      Protected _FillColor As System.Drawing.Color
       Protected _FillPattern As FillPatterns = FillPatterns.None
       ''' <summary>
       ''' 255 is fully opaque.
@@ -46,7 +46,7 @@ Namespace Drawings.Charts
             Return _fGroup
          End Get
       End Property
-      Public Overridable ReadOnly Property PenColor() As Drawing.Color
+      Public Overridable ReadOnly Property PenColor() As System.Drawing.Color
          Get
             Return _PenColor
          End Get

@@ -68,9 +68,9 @@ Namespace Drawings.Charts
         ''' Returns the first palette colour that no series pen uses yet. Once all seven are taken,
         ''' it returns a random colour.
         ''' </summary>
-        Private Function GetFirstUnusedColor() As Drawing.Color
+        Private Function GetFirstUnusedColor() As System.Drawing.Color
 
-            Dim colors As New List(Of Drawing.Color) From {Drawing.Color.Red, Drawing.Color.Green, Drawing.Color.Blue, Drawing.Color.Cyan, Drawing.Color.Brown, Drawing.Color.Magenta, Drawing.Color.Yellow}
+            Dim colors As New List(Of System.Drawing.Color) From {System.Drawing.Color.Red, System.Drawing.Color.Green, System.Drawing.Color.Blue, System.Drawing.Color.Cyan, System.Drawing.Color.Brown, System.Drawing.Color.Magenta, System.Drawing.Color.Yellow}
             For Each c In colors
                 If Not ColorIsUsed(c) Then Return c
             Next
@@ -83,7 +83,7 @@ Namespace Drawings.Charts
         ''' Only series polylines with a set pen count, and only R, G and B are compared. Colours
         ''' that differ only in alpha or name count as the same.
         ''' </summary>
-        Private Function ColorIsUsed(c As Drawing.Color) As Boolean
+        Private Function ColorIsUsed(c As System.Drawing.Color) As Boolean
 
             For Each obj In _Elements
                 If TypeOf obj Is Polyline Then
@@ -102,7 +102,7 @@ Namespace Drawings.Charts
 
         End Function
 
-        Private Function GetRandomColor() As Drawing.Color
+        Private Function GetRandomColor() As System.Drawing.Color
             ' Rnd returns a value in [0, 1), so each channel lies in 0..254.
             Dim iRed As Integer = CInt(Int(255 * Rnd()))
             Dim iGreen As Integer = CInt(Int(255 * Rnd()))
@@ -125,9 +125,9 @@ Namespace Drawings.Charts
             Dim l2 As New VelmeMex.Geometry.Polyline({New VelmeMex.Geometry.Point(1980, 180), New VelmeMex.Geometry.Point(1987, 190), New VelmeMex.Geometry.Point(1992, 220), New VelmeMex.Geometry.Point(1998, 240), New VelmeMex.Geometry.Point(2015, 298)})
             Dim l3 As New VelmeMex.Geometry.Polyline({New VelmeMex.Geometry.Point(1982, 190), New VelmeMex.Geometry.Point(1988, 212), New VelmeMex.Geometry.Point(1991, 211), New VelmeMex.Geometry.Point(1998, 156), New VelmeMex.Geometry.Point(2013, 297)})
 
-            LCh.AddPolyline(l1, "Revenue", Drawing.Color.Red, Constants.LineTypes.DASHED, 1.0)
-            LCh.AddPolyline(l2, "Expenses", Drawing.Color.Blue, Constants.LineTypes.SOLID, 0.2)
-            LCh.AddPolyline(l3, "Equity", Drawing.Color.Green, Constants.LineTypes.DOT, 0.8)
+            LCh.AddPolyline(l1, "Revenue", System.Drawing.Color.Red, Constants.LineTypes.DASHED, 1.0)
+            LCh.AddPolyline(l2, "Expenses", System.Drawing.Color.Blue, Constants.LineTypes.SOLID, 0.2)
+            LCh.AddPolyline(l3, "Equity", System.Drawing.Color.Green, Constants.LineTypes.DOT, 0.8)
 
             Return LCh
 

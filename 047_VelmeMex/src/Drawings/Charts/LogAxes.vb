@@ -184,11 +184,11 @@ Namespace Drawings.Charts
             ' Clear figures on document
             _fGroup.ClearFigures()
 
-            Dim colorLightGray As New Drawing.Color
-            colorLightGray = Drawing.Color.FromArgb(230, 230, 230)
+            Dim colorLightGray As New System.Drawing.Color
+            colorLightGray = System.Drawing.Color.FromArgb(230, 230, 230)
 
-            Dim colorGray As New Drawing.Color
-            colorGray = Drawing.Color.FromArgb(180, 180, 180)
+            Dim colorGray As New System.Drawing.Color
+            colorGray = System.Drawing.Color.FromArgb(180, 180, 180)
 
             Dim li As VectorDraw.Professional.vdFigures.vdLine, l2 As VectorDraw.Professional.vdFigures.vdLine
 

@@ -50,8 +50,8 @@ Namespace Drawings.Charts
             _Label = Label
             ' Same defaults as LineChart.AddMark: a red pen and a light yellow fill when no colour
             ' is given.
-            _PenColor = If(Not cPenColor = Nothing, cPenColor, Drawing.Color.Red)
-            _FillColor = If(Not FillColor = Nothing, FillColor, Drawing.Color.LightYellow)
+            _PenColor = If(Not cPenColor = Nothing, cPenColor, System.Drawing.Color.Red)
+            _FillColor = If(Not FillColor = Nothing, FillColor, System.Drawing.Color.LightYellow)
             _LineType = LineType
             _PenWidth = PenWidth
             _FillPattern = FillPattern

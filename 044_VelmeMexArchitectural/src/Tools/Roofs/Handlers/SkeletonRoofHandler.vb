@@ -46,7 +46,7 @@ Namespace Tools.Roofs.Handlers
             Dim possiblePerimeter = GetPossiblePerimeter(point)
             If possiblePerimeter IsNot Nothing Then
                 tool.vd.SetCursor(CursorType.SelectObject)
-                result.Add(possiblePerimeter.Outer.ToVdPolyline(Document, Drawing.Color.Blue, 100, , , False))
+                result.Add(possiblePerimeter.Outer.ToVdPolyline(Document, System.Drawing.Color.Blue, 100, , , False))
                 Return New ActionDrawResult(point, result,
                        SimpleLocalization.L("Click to select as roof perimeter",
                           "Κάντε κλικ για επιλογή ως περίμετρο στέγης"))
@@ -66,7 +66,7 @@ Namespace Tools.Roofs.Handlers
                 ' The rubber-band preview is an open line through the clicked points and the
                 ' cursor.
                 result.Add((New Polyline(False, ClickedPoints.Concat({point}).ToArray)).
-                           ToVdPolyline(Document, Drawing.Color.Blue, 100,
+                           ToVdPolyline(Document, System.Drawing.Color.Blue, 100,
                                         , , False))
                 Return New ActionDrawResult(point, result, description)
             End If

@@ -31,7 +31,7 @@ Namespace Products.Sketches.Accessories
         ''' With curveResolution 0 only centrelines and port markers are drawn. Otherwise the body
         ''' shape is picked by Port1's size units and connection type.
         ''' </summary>
-        Public Overrides Function GetAccessoryModel3DFigures(doc As VectorDraw.Professional.vdObjects.vdDocument, renderMode As Drawings.ViewTypes3D, myColor As Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer, Optional extraData As ModelerExtraData = Nothing) As System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Public Overrides Function GetAccessoryModel3DFigures(doc As VectorDraw.Professional.vdObjects.vdDocument, renderMode As Drawings.ViewTypes3D, myColor As System.Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer, Optional extraData As ModelerExtraData = Nothing) As System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim sketchItems As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
@@ -118,7 +118,7 @@ Namespace Products.Sketches.Accessories
         ''' <summary>
         ''' PEX elbow: a press ring at each port plus a bent tube between them.
         ''' </summary>
-        Private Function Elbow90Deg_PEX(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Private Function Elbow90Deg_PEX(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As System.Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim pipeSketchItems As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
@@ -182,7 +182,7 @@ Namespace Products.Sketches.Accessories
         ''' <summary>
         ''' PP-R elbow: two plain sleeves joined by a quarter torus.
         ''' </summary>
-        Private Function Elbow90Deg_PP_R_OD(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Private Function Elbow90Deg_PP_R_OD(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As System.Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim pipeSketchItems As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
@@ -231,7 +231,7 @@ Namespace Products.Sketches.Accessories
         ''' <summary>
         ''' Soldered copper elbow: sleeves with a wall of L10 and a bend of radius L11.
         ''' </summary>
-        Private Function Elbow90Deg_Copper_Soldered(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Private Function Elbow90Deg_Copper_Soldered(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As System.Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim pipeSketchItems As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
@@ -276,7 +276,7 @@ Namespace Products.Sketches.Accessories
         ''' Pressed copper elbow: like the soldered form, with a press bead set into the sleeve
         ''' wall.
         ''' </summary>
-        Private Function Elbow90Deg_Copper_Pressed(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Private Function Elbow90Deg_Copper_Pressed(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As System.Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim pipeSketchItems As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
@@ -323,7 +323,7 @@ Namespace Products.Sketches.Accessories
         ''' <summary>
         ''' Threaded gunmetal elbow, sized from the ISO 228 or ISO 7 thread tables.
         ''' </summary>
-        Private Function Elbow90Deg_GunMetal_Threaded(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Private Function Elbow90Deg_GunMetal_Threaded(doc As VectorDraw.Professional.vdObjects.vdDocument, myColor As System.Drawing.Color, lAssemblyView As Boolean, curveResolution As Integer) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             Dim pipeSketchItems As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 

@@ -236,7 +236,7 @@ Public Class RadiatorValveAngle
             ' Port 1 sits at the inlet leg's base and points along +Z, into the valve.
             Dim lPoint = New Point(0, 0, -L2)
             Dim lLine As New Line(lPoint, New Point(lPoint.X, lPoint.Y, lPoint.Z + 1))
-            Return New ConnectionPort(lLine, AccessoryModel.Port1, ModelConnection.Directions.Inlet, ConnectionPort.ConnectionTypes.PipeAccessory, VelmeMex.Piping.Elements.PipeRunningFluid.Undefined, Drawing.Color.Red, "Port1", Nothing, Nothing, 0.08)
+            Return New ConnectionPort(lLine, AccessoryModel.Port1, ModelConnection.Directions.Inlet, ConnectionPort.ConnectionTypes.PipeAccessory, VelmeMex.Piping.Elements.PipeRunningFluid.Undefined, System.Drawing.Color.Red, "Port1", Nothing, Nothing, 0.08)
         End Get
     End Property
     Public ReadOnly Property ConnectionPort2 As ConnectionPort
@@ -244,7 +244,7 @@ Public Class RadiatorValveAngle
             ' Port 2 sits where the assembly body ends, L8 short of L0, and points along +Y.
             Dim lPoint = New Point(0, L0 - L8, 0)
             Dim lLine As New Line(lPoint, New Point(lPoint.X, lPoint.Y + 1, lPoint.Z))
-            Return New ConnectionPort(lLine, AccessoryModel.Port2, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.PipeAccessory, VelmeMex.Piping.Elements.PipeRunningFluid.Undefined, Drawing.Color.Blue, "Port2", Nothing, Nothing, 0.08)
+            Return New ConnectionPort(lLine, AccessoryModel.Port2, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.PipeAccessory, VelmeMex.Piping.Elements.PipeRunningFluid.Undefined, System.Drawing.Color.Blue, "Port2", Nothing, Nothing, 0.08)
         End Get
     End Property
     Public Overrides Function GetConnectionPorts(Optional extraData As ModelerExtraData = Nothing) As ExtendedList(Of ConnectionPort)

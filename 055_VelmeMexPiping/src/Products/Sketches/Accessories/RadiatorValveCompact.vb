@@ -22,7 +22,7 @@ Public Class RadiatorValveCompact : Inherits InformationModeler
 
 #Region "Methods"
 
-    Public Overrides Function GetAccessoryModel3DFigures(doc As vdDocument, renderMode As ViewTypes3D, myColor As Drawing.Color,
+    Public Overrides Function GetAccessoryModel3DFigures(doc As vdDocument, renderMode As ViewTypes3D, myColor As System.Drawing.Color,
                                                          lAssemblyView As Boolean, curveResolution As Integer, Optional extraData As ModelerExtraData = Nothing) As Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
         'CurveResolution variable is different bacause we do not keep this in the table
