@@ -44,17 +44,17 @@ Public Class ShadingCalculations
                                                                    windowWidth As Double,
                                                                    windowHeight As Double,
                                                                    windowTilt_deg As Double,
-                                                                   ByRef overhang As Polyline,
-                                                                   ByRef overhang_Solar As Polyline,
+                                                                   ByRef overhang As Geometry.Polyline,
+                                                                   ByRef overhang_Solar As Geometry.Polyline,
                                                                    ByRef overhang_npc As Double,
-                                                                   ByRef finLeft As Polyline,
-                                                                   ByRef finLeft_Solar As Polyline,
+                                                                   ByRef finLeft As Geometry.Polyline,
+                                                                   ByRef finLeft_Solar As Geometry.Polyline,
                                                                    ByRef finLeft_npc As Double,
-                                                                   ByRef finRight As Polyline,
-                                                                   ByRef finRight_Solar As Polyline,
+                                                                   ByRef finRight As Geometry.Polyline,
+                                                                   ByRef finRight_Solar As Geometry.Polyline,
                                                                    ByRef finRight_npc As Double,
-                                                                   ByRef louvres As List(Of Polyline),
-                                                                   ByRef louvres_Solar As List(Of Polyline),
+                                                                   ByRef louvres As List(Of Geometry.Polyline),
+                                                                   ByRef louvres_Solar As List(Of Geometry.Polyline),
                                                                    ByRef totalShadePercentage As Double) As Double
 
         overhang = Nothing : overhang_Solar = Nothing : overhang_npc = 0
@@ -121,8 +121,8 @@ Public Class ShadingCalculations
             ' LouvresVerticalOffset over the window's head and each next one LouvresVerticalSpacing
             ' lower. Each blade is LouvresBladeDepth deep and falls LouvresAngle degrees towards the
             ' outside.
-            louvres = New List(Of Polyline)
-            louvres_Solar = New List(Of Polyline)
+            louvres = New List(Of Geometry.Polyline)
+            louvres_Solar = New List(Of Geometry.Polyline)
             Dim e = localShading.LouvresHorizontalOverlap
             Dim tilt = Angle.DToR(localShading.LouvresAngle, False)
             Dim dIn = localShading.LouvresDistanceFromWindow
@@ -133,9 +133,9 @@ Public Class ShadingCalculations
                 Dim yOut = yIn - drop
                 Dim plate = {P3(-e, yIn, dIn), P3(windowWidth + e, yIn, dIn), P3(windowWidth + e, yOut, dOut), P3(-e, yOut, dOut)}
                 Dim shadow = ProjectOnWindowPlane(plate, tanGamma, tanProfile)
-                louvres.Add(New Polyline(shadow, True))
+                louvres.Add(New Geometry.Polyline(shadow, True))
                 Dim onWindow = ClipToWindow(shadow, windowWidth, windowHeight)
-                If onWindow.Count >= 3 Then louvres_Solar.Add(New Polyline(onWindow, True))
+                If onWindow.Count >= 3 Then louvres_Solar.Add(New Geometry.Polyline(onWindow, True))
                 shadowPolygons.Add(shadow)
             Next
         End If
@@ -166,12 +166,12 @@ Public Class ShadingCalculations
         Return plate.Select(Function(p) New Point(p.X + p.Z * tanGamma, p.Y - p.Z * tanProfile, 0)).ToList()
     End Function
 
-    Private Shared Sub ShadowResults(shadow As List(Of Point), window As List(Of Point), ByRef whole As Polyline, ByRef onWindow As Polyline, ByRef percentage As Double)
-        whole = New Polyline(shadow, True)
+    Private Shared Sub ShadowResults(shadow As List(Of Point), window As List(Of Point), ByRef whole As Geometry.Polyline, ByRef onWindow As Geometry.Polyline, ByRef percentage As Double)
+        whole = New Geometry.Polyline(shadow, True)
         Dim w = window(2).X, h = window(2).Y
         Dim clipped = ClipToWindow(shadow, w, h)
         If clipped.Count >= 3 Then
-            onWindow = New Polyline(clipped, True)
+            onWindow = New Geometry.Polyline(clipped, True)
             percentage = System.Math.Min(100, 100 * System.Math.Abs(SignedArea(clipped)) / (w * h))
         Else
             onWindow = Nothing

@@ -207,9 +207,9 @@ Namespace Elements
         End Property
 
         Private _Polyline As Object
-        ReadOnly Property Polyline As Polyline
+        ReadOnly Property Polyline As Geometry.Polyline
             Get
-                Return CType(_Polyline, Polyline)
+                Return CType(_Polyline, Geometry.Polyline)
             End Get
         End Property
 
@@ -262,7 +262,7 @@ Namespace Elements
         ''' <summary>
         ''' Annotations never report an overlap with other elements.
         ''' </summary>
-        Public Overrides Function Overlaps(ByVal other As Element) As Polyline
+        Public Overrides Function Overlaps(ByVal other As Element) As Geometry.Polyline
             Return Nothing
         End Function
         ''' <summary>
@@ -277,7 +277,7 @@ Namespace Elements
             Dim p2 As Point = p1.Polar(+HALF_PI, Me.Height)
             Dim p3 As Point = p2.Polar(0, Me.Width)
             Dim p4 As Point = p1.Polar(0, Me.Width)
-            _Polyline = New Polyline({p1, p2, p3, p4})
+            _Polyline = New Geometry.Polyline({p1, p2, p3, p4})
             Polyline.IsClosed = True
             _Grips.Clear()
             ' Each edge gets a midpoint grip, and the edge itself is kept in ExtraProperties so an
@@ -320,7 +320,7 @@ Namespace Elements
                         ' an edge of length 1 they sit 0.125 and 0.375 from the corner.
                         Dim c1 As Point = closestendpointonorithwestcorner.Polar(distlinewisedisp, .Item(thelinesegmentindexhavingClosestPointtoEndArrow).Length / 8)
                         Dim c2 As Point = c1.Polar(distlinewisedisp, .Item(thelinesegmentindexhavingClosestPointtoEndArrow).Length / 4)
-                        _Polyline = New Polyline
+                        _Polyline = New Geometry.Polyline
                         For i As Integer = 0 To .Count - 1
                             Dim thelnseg As Line = .Item(i)
                             Dim v As New Vertex(thelnseg.FromPoint)

@@ -17,12 +17,12 @@ Public Class Beam
     ''' <summary>
     ''' The apparent bottom edge
     ''' </summary>
-    Public ReadOnly Property Bottom As New Polyline
+    Public ReadOnly Property Bottom As New Geometry.Polyline
 
     ''' <summary>
     ''' The top edge
     ''' </summary>
-    Public ReadOnly Property Top As New Polyline
+    Public ReadOnly Property Top As New Geometry.Polyline
 
     ''' <summary>
     ''' Creates a new, blank member
@@ -30,7 +30,7 @@ Public Class Beam
     Public Sub New()
     End Sub
 
-    Public Sub New(name As String, bottom As Polyline, height As Double, floor As Floor, constructionType As ConstructionType)
+    Public Sub New(name As String, bottom As Geometry.Polyline, height As Double, floor As Floor, constructionType As ConstructionType)
         Me.Name = name
         Me.Floor = floor
         _Bottom = bottom.Copy
@@ -164,7 +164,7 @@ Public Class Beam
         Return BoundingBox.IsPointInside(p) AndAlso _Bottom.Includes(p) OrElse _Top.Includes(p)
     End Function
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 

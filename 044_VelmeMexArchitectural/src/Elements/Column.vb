@@ -23,14 +23,14 @@ Namespace Elements
 
 #Region "Fields & Constructors"
 
-        Private _Bottom As Polyline = New Geometry.Polyline()
-        Private _Top As Polyline = New Geometry.Polyline()
+        Private _Bottom As Geometry.Polyline = New Geometry.Polyline()
+        Private _Top As Geometry.Polyline = New Geometry.Polyline()
 
         Public Sub New()
             MyBase.New()
         End Sub
 
-        Public Sub New(name As String, bottom As Polyline, height As Double,
+        Public Sub New(name As String, bottom As Geometry.Polyline, height As Double,
                        floor As Floor, constructionType As ConstructionType)
             MyBase.New()
             Me.Name = name
@@ -80,17 +80,17 @@ Namespace Elements
             End Get
         End Property
 
-        Public ReadOnly Property Bottom As Polyline
+        Public ReadOnly Property Bottom As Geometry.Polyline
             Get
                 Return _Bottom
             End Get
         End Property
 
-        Public Property Top As Polyline
+        Public Property Top As Geometry.Polyline
             Get
                 Return _Top
             End Get
-            Set(value As Polyline)
+            Set(value As Geometry.Polyline)
                 _Top = value
             End Set
         End Property
@@ -138,7 +138,7 @@ Namespace Elements
             End Set
         End Property
 
-        Public Property TopBeforeRoof As Polyline = New Geometry.Polyline()
+        Public Property TopBeforeRoof As Geometry.Polyline = New Geometry.Polyline()
 
         <PropertyCategory(PropertyCategory.Rest)>
         <LocalizedNames("Floor-relative elevation", "Οροφοσχετικό υψόμετρο")>
@@ -207,7 +207,7 @@ Namespace Elements
             End If
         End Function
 
-        Public Overrides Function Overlaps(other As Element) As Polyline
+        Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
             Return Nothing
         End Function
 
@@ -227,7 +227,7 @@ Namespace Elements
 #Region "Methods: graphics/UI"
 
         Public Overrides Function GetOutline(Document As vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As List(Of vdFigure)
-            Return {_Bottom.ToVdPolyline(Document, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)}.Cast(Of vdFigure).ToList()
+            Return {_Bottom.ToVdPolyline(Document, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.Closed)}.Cast(Of vdFigure).ToList()
         End Function
 
         Public Overrides Function GetSketch(document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, Optional forFloor As Floor = Nothing) As Sketch
@@ -274,12 +274,12 @@ Namespace Elements
             Return Bottom.LineSegments.Take(2).Select(Function(s) Line.FromCenter(Bottom.Center, length, s.Angle))
         End Function
 
-        Public Function GetSnapBoxes(Optional length As Double = 50.0) As IEnumerable(Of Polyline)
+        Public Function GetSnapBoxes(Optional length As Double = 50.0) As IEnumerable(Of Geometry.Polyline)
             Return Bottom.LineSegments.Select(Function(segment)
                                                   ' Adding pi to the angle toward the center turns
                                                   ' each box outward from its side.
                                                   Dim angleFromCenter = segment.MidPoint.GetAngle(Bottom.Center)
-                                                  Return Polyline.GetRectangle(segment, angleFromCenter + System.Math.PI, length)
+                                                  Return Geometry.Polyline.GetRectangle(segment, angleFromCenter + System.Math.PI, length)
                                               End Function)
         End Function
         Public Function SnapBoxesContain(point As Geometry.Point) As Boolean

@@ -473,9 +473,9 @@ Public Class Dimension
     End Property
 
 
-    Public ReadOnly Property Arrows As List(Of Polyline)
+    Public ReadOnly Property Arrows As List(Of Geometry.Polyline)
         Get
-            Dim lstArrows As New List(Of Polyline)
+            Dim lstArrows As New List(Of Geometry.Polyline)
             If Not ArrowsVisible Then Return lstArrows
 
             Dim nAng = BaseLine.Angle
@@ -487,7 +487,7 @@ Public Class Dimension
             Dim Vertex1 = New Vertex(Vertex0.Polar(nAng, ArrowsLength))
             Dim Vertex2 = New Vertex(Vertex1.Polar(nAng + Math.PI / 2, ArrowsHeight / 2))
             Dim Vertex3 = New Vertex(Vertex1.Polar(nAng - Math.PI / 2, ArrowsHeight / 2))
-            Dim advtx As New Polyline({Vertex0, Vertex2, Vertex3}) With {.IsClosed = True}
+            Dim advtx As New Geometry.Polyline({Vertex0, Vertex2, Vertex3}) With {.IsClosed = True}
             lstArrows.Add(advtx)
 
             Vertex0 = New Vertex(MeasureLine.ToPoint)
@@ -496,7 +496,7 @@ Public Class Dimension
             Vertex1 = New Vertex(Vertex0.Polar(nAng - Math.PI, ArrowsLength))
             Vertex2 = New Vertex(Vertex1.Polar(nAng + Math.PI / 2, ArrowsHeight / 2))
             Vertex3 = New Vertex(Vertex1.Polar(nAng - Math.PI / 2, ArrowsHeight / 2))
-            advtx = New Polyline({Vertex0, Vertex2, Vertex3}) With {
+            advtx = New Geometry.Polyline({Vertex0, Vertex2, Vertex3}) With {
                 .IsClosed = True
             }
             lstArrows.Add(advtx)
@@ -611,7 +611,7 @@ Public Class Dimension
         End Get
     End Property
 
-    Public ReadOnly Property Area As Polyline
+    Public ReadOnly Property Area As Geometry.Polyline
         Get
             Return _Area
         End Get
@@ -638,7 +638,7 @@ Public Class Dimension
         End Get
     End Property
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 
@@ -659,8 +659,8 @@ Public Class Dimension
     ''' extension line, and comes back along the inner sides. Vertices are appended in walking
     ''' order, so the blocks must stay in this sequence or the polygon crosses itself.
     ''' </summary>
-    Private Function GetArea() As Polyline
-        Dim plArea As New Polyline
+    Private Function GetArea() As Geometry.Polyline
+        Dim plArea As New Geometry.Polyline
         Dim nClear As Double = 0.05
         Dim nAng = BaseLine.Angle
         Dim nAngle As Double = nAng

@@ -116,7 +116,7 @@ Public Class Door
     ''' <summary>
     ''' Outline of door in plan
     ''' </summary>
-    ReadOnly Property FullPolyline As Polyline
+    ReadOnly Property FullPolyline As Geometry.Polyline
         Get
             Return _FullPolyline
         End Get
@@ -189,7 +189,7 @@ Public Class Door
         ' inverted, so RightLine.FromPoint faces _ToPoint and RightLine.ToPoint faces _FromPoint.
         ' The In cases in GetDoorEdge and GetFullPolyline rely on that pairing.
         _RightLine = _Line.GetDisplaced(_Line.Angle - 0.5 * Math.PI, Me.Wall.Thickness).GetInverted
-        _Polyline = New Polyline({_FromPoint, _ToPoint, RightLine.FromPoint, RightLine.ToPoint})
+        _Polyline = New Geometry.Polyline({_FromPoint, _ToPoint, RightLine.FromPoint, RightLine.ToPoint})
         ' DoorEdge and FullPolyline read both lines, and the bounding box is built from
         ' FullPolyline, so these steps must stay in this order after the lines are set.
         _DoorEdge = GetDoorEdge(Me.DoorType, Me.OpeningType.DoorType, Me.LeftLine, Me.RightLine)
@@ -217,7 +217,7 @@ Public Class Door
         End Select
         Return a
     End Function
-    Public Shared Function GetFullPolyline(DoorType As Door.DoorTypes, openType As OpeningType.DoorOpenType, BaseLine As Line, RightLine As Line) As Polyline
+    Public Shared Function GetFullPolyline(DoorType As Door.DoorTypes, openType As OpeningType.DoorOpenType, BaseLine As Line, RightLine As Line) As Geometry.Polyline
         Dim ListVertex As New List(Of Vertex)
         Select Case openType
             Case OpeningType.DoorOpenType.Single_
@@ -319,7 +319,7 @@ Public Class Door
                 ListVertex.Add(New Vertex(P4, 0))
                 ListVertex.Add(New Vertex(P3, 0))
         End Select
-        Return New Polyline(ListVertex, False)
+        Return New Geometry.Polyline(ListVertex, False)
     End Function
 
     Overrides Function IsPointInside(p As Point, Optional Threshold As Double = 0.05) As Boolean
@@ -456,7 +456,7 @@ Public Class Door
     End Function
     Protected Overrides Function GetFlatFigures(document As vdDocument, Selected As Boolean) As List(Of vdFigure)
         Dim figures As New List(Of vdFigure)
-        Dim p As New Polyline(FullPolyline)
+        Dim p As New Geometry.Polyline(FullPolyline)
         ' All flat-view figures lie in the floor's elevation plane. Unlike GetSketch, the pen is
         ' always foreground and no distances or tag are drawn.
         Dim topElevation As Double = Floor.Elevation

@@ -116,7 +116,7 @@ Namespace Elements
             ' walls do not intersect.
             For Each wall2 In Building.GetWalls(Building.ActiveFloor)
                 If NeedToCheckWallsForOverlap(w, wall2) Then
-                    Dim overlapPL As Polyline = w.Overlaps(wall2)
+                    Dim overlapPL As Geometry.Polyline = w.Overlaps(wall2)
                     If Not overlapPL Is Nothing Then
                         Dim newOverLap As New Overlap(w, wall2, overlapPL)
                         _Overlaps.Add(newOverLap)
@@ -157,7 +157,7 @@ Namespace Elements
                 For Each el2 In walls
                     If NeedToCheckWallsForOverlap(el, el2) Then
                         If Not Overlap.ListContains(newOverlaps, el, el2) Then
-                            Dim OverlapPL As Polyline = el.Overlaps(el2)
+                            Dim OverlapPL As Geometry.Polyline = el.Overlaps(el2)
                             If Not OverlapPL Is Nothing Then
                                 newOverlaps.Add(New Overlap(el, el2, OverlapPL))
                             End If
@@ -205,8 +205,8 @@ Namespace Elements
             End Set
         End Property
 
-        Public Property SelectionBox As Polyline
-            Set(value As Polyline)
+        Public Property SelectionBox As Geometry.Polyline
+            Set(value As Geometry.Polyline)
                 _selBox = value
             End Set
             Get
@@ -738,7 +738,7 @@ Namespace Elements
             SelectionBox = GetSelectionBox(Selection)
         End Sub
 
-        Private Function GetSelectionBox(Selected As List(Of Element)) As Polyline
+        Private Function GetSelectionBox(Selected As List(Of Element)) As Geometry.Polyline
             Dim b As New Box
             For Each el As Element In Selected
                 b.ExpandToInclude(el.BoundingBox)

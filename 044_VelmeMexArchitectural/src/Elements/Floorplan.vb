@@ -66,7 +66,7 @@ Public Class FloorPlan
         Return False
     End Function
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 

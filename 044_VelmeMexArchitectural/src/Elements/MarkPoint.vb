@@ -56,7 +56,7 @@ Public Class MarkPoint
         Return s
     End Function
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 

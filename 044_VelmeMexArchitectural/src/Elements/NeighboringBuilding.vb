@@ -24,7 +24,7 @@ Public Class NeighboringBuilding
     ''' Base must be assigned before TextPoint and UpdateGeometry, because both read it. The tag
     ''' starts at the base centroid, and the bounding box is rebuilt from the new base.
     ''' </summary>
-    Public Sub New(ByVal name As String, ByVal basePolyline As Polyline, ByVal height As Double, ByVal floor As Floor, ByVal color As Color, opacity As Integer)
+    Public Sub New(ByVal name As String, ByVal basePolyline As Geometry.Polyline, ByVal height As Double, ByVal floor As Floor, ByVal color As Color, opacity As Integer)
         Me.Name = name
         Me._Base = basePolyline
         Me._Height.Value = height
@@ -36,8 +36,8 @@ Public Class NeighboringBuilding
     End Sub
 #End Region 'Constructor
 
-    Private _Base As New Polyline
-    Public ReadOnly Property Base As Polyline
+    Private _Base As New Geometry.Polyline
+    Public ReadOnly Property Base As Geometry.Polyline
         Get
             Return Me._Base
         End Get
@@ -57,11 +57,11 @@ Public Class NeighboringBuilding
             Me._Height.Value = value
         End Set
     End Property
-    Public ReadOnly Property RoofPerimeter As Polyline
+    Public ReadOnly Property RoofPerimeter As Geometry.Polyline
         Get
             ' Rebuilt from Base on every call and raised by Height in Z, so it always follows the
             ' current base and height.
-            Return New Polyline(Me.Base).WithExtraZ(Me.Height)
+            Return New Geometry.Polyline(Me.Base).WithExtraZ(Me.Height)
         End Get
     End Property
     Public Overrides ReadOnly Property Domain As Domains
@@ -324,8 +324,8 @@ Public Class NeighboringBuilding
                           End Sub)
         figs.AddRange(extrusion)
         ' Base and roof outlines are added after the extrusion, at weight 60.
-        figs.Add(Me.Base.ToVdPolyline(document, extrusionColor, CType(60, VdConstLineWeight), Polyline.ClosedFlagArgument.DoesNotMatter, Nothing, False, "", Nothing))
-        figs.Add(Me.RoofPerimeter.ToVdPolyline(document, extrusionColor, CType(60, VdConstLineWeight), Polyline.ClosedFlagArgument.DoesNotMatter, Nothing, False, "", Nothing))
+        figs.Add(Me.Base.ToVdPolyline(document, extrusionColor, CType(60, VdConstLineWeight), Geometry.Polyline.ClosedFlagArgument.DoesNotMatter, Nothing, False, "", Nothing))
+        figs.Add(Me.RoofPerimeter.ToVdPolyline(document, extrusionColor, CType(60, VdConstLineWeight), Geometry.Polyline.ClosedFlagArgument.DoesNotMatter, Nothing, False, "", Nothing))
         'Φτιάχνουμε γραμμές που ενώνουν την περίμερο με το έδαφος (η τρίτη διάσταση πραγματικά μας εμποδίζει στην οπτικοποίηση αυτού του αντικειμένου)
         Dim Lines As List(Of vdFigures.vdLine) = Me.Base.Vertexes.Select(Function(v) New vdFigures.vdLine(document, CType(v, Point).TogPoint, CType(v, Point).WithExtraZ(Me.Height).TogPoint)).ToList
         Lines.ForEach(Sub(l)
@@ -342,7 +342,7 @@ Public Class NeighboringBuilding
     Public Overrides Function GetOutline(document As vdDocument, color As Color, mouseDownPoint As aPoint) As List(Of vdPrimaries.vdFigure)
         Dim ar As New List(Of vdPrimaries.vdFigure)
         ' The outline holds only the base footprint, with no roof or vertical edges.
-        ar.Add(Me.Base.ToVdPolyline(document, color, CType(0, VdConstLineWeight), Polyline.ClosedFlagArgument.DoesNotMatter, Nothing, False, "", Nothing))
+        ar.Add(Me.Base.ToVdPolyline(document, color, CType(0, VdConstLineWeight), Geometry.Polyline.ClosedFlagArgument.DoesNotMatter, Nothing, False, "", Nothing))
         Return ar
     End Function
 

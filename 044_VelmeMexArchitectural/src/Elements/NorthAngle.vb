@@ -92,7 +92,7 @@ Public Class NorthAngle
         Return False
     End Function
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 

@@ -340,18 +340,18 @@ Public MustInherit Class Opening
 
 #End Region
 
-    Public Function GetLowerFrame() As Polyline
-        ' Same outline as Polyline, lifted to absolute height: floor, wall and opening elevations
+    Public Function GetLowerFrame() As Geometry.Polyline
+        ' Same outline as Geometry.Polyline, lifted to absolute height: floor, wall and opening elevations
         ' added together.
-        Return (New Polyline(True, LeftLine.FromPoint, LeftLine.ToPoint, RightLine.FromPoint, RightLine.ToPoint)).WithZ(Floor.Elevation + Wall.Elevation + Elevation)
+        Return (New Geometry.Polyline(True, LeftLine.FromPoint, LeftLine.ToPoint, RightLine.FromPoint, RightLine.ToPoint)).WithZ(Floor.Elevation + Wall.Elevation + Elevation)
     End Function
 
-    Public Function GetUpperFrame() As Polyline
+    Public Function GetUpperFrame() As Geometry.Polyline
         Return GetLowerFrame().WithExtraZ(Height)
     End Function
 
-    Public Function GetLeftFace(Optional OverrideHeight As Double = -1) As Polyline
-        Dim res As New Polyline
+    Public Function GetLeftFace(Optional OverrideHeight As Double = -1) As Geometry.Polyline
+        Dim res As New Geometry.Polyline
         ' This z leaves out Floor.Elevation, unlike GetLowerFrame and HeightSpan, so the face is
         ' relative to the floor.
         Dim z As Double = Wall.Elevation + Elevation
@@ -370,8 +370,8 @@ Public MustInherit Class Opening
         Return res
     End Function
 
-    Public Function GetRightFace() As Polyline
-        Dim res As New Polyline
+    Public Function GetRightFace() As Geometry.Polyline
+        Dim res As New Geometry.Polyline
         Dim z As Double = Wall.Elevation + Elevation
         res.Vertexes.Add(New Vertex(RightLine.FromPoint.X, RightLine.FromPoint.Y, z - 0.001, 0, 801))
         res.Vertexes.Add(New Vertex(RightLine.ToPoint.X, RightLine.ToPoint.Y, z - 0.001, 0, 801))
@@ -548,9 +548,9 @@ Public MustInherit Class Opening
             Return LeftLine.GetDisplaced(FromPoint.GetAngle(ToPoint) - PI / 2, Wall.Thickness / 2)
         End Get
     End Property
-    Public ReadOnly Property Polyline As Polyline
+    Public ReadOnly Property Polyline As Geometry.Polyline
         Get
-            Return CType(_Polyline, Polyline)
+            Return CType(_Polyline, Geometry.Polyline)
         End Get
     End Property
 
@@ -613,8 +613,8 @@ Public MustInherit Class Opening
         l.Tag = "left"
         _LeftLine = l
         _RightLine = l.GetDisplaced(l.Angle - PI / 2, Wall.Thickness).GetInverted
-        _Polyline = New Polyline(_FromPoint, _ToPoint, RightLine.FromPoint, RightLine.ToPoint)
-        CType(_Polyline, Polyline).IsClosed = True
+        _Polyline = New Geometry.Polyline(_FromPoint, _ToPoint, RightLine.FromPoint, RightLine.ToPoint)
+        CType(_Polyline, Geometry.Polyline).IsClosed = True
         _BoundingBox = New Box(Polyline)
     End Sub
 
@@ -643,8 +643,8 @@ Public MustInherit Class Opening
         Return BoundingBox.IsPointInside(p, 0) AndAlso Polyline.Includes(p)
     End Function
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
-        Dim res As Polyline = Nothing
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
+        Dim res As Geometry.Polyline = Nothing
         Return res
     End Function
 
@@ -709,10 +709,10 @@ Public MustInherit Class Opening
         Return res
     End Function
 
-    Private Function GetPolyline(a As Line, b As Line) As Polyline
+    Private Function GetPolyline(a As Line, b As Line) As Geometry.Polyline
         ' a and b must run the same direction; the order From, To, b.To, b.From then closes a quad
         ' that does not cross itself.
-        Return New Polyline(True, a.FromPoint, a.ToPoint, b.ToPoint, b.FromPoint)
+        Return New Geometry.Polyline(True, a.FromPoint, a.ToPoint, b.ToPoint, b.FromPoint)
     End Function
 
     Private Function HasBaseThermalBridge() As Boolean
@@ -729,7 +729,7 @@ Public MustInherit Class Opening
         Return System.Math.Abs(OpeningType.ThermalBridgeSides.Psi) > 0.0001
     End Function
 
-    Private Function GetBaseThermalBridgePolyline() As Polyline
+    Private Function GetBaseThermalBridgePolyline() As Geometry.Polyline
         Dim l As Line = (New Line(LeftLine.FromPoint, LeftLine.ToPoint, "").WithZ(Floor.Elevation + Wall.Elevation + Elevation))
         ' Returns Nothing when the wall has no interior line or the projection fails;
         ' GetThermalBridges3dPolylines drops these.
@@ -740,7 +740,7 @@ Public MustInherit Class Opening
         Return GetPolyline(projected, l)
     End Function
 
-    Private Function GetTopThermalBridgePolyline() As Polyline
+    Private Function GetTopThermalBridgePolyline() As Geometry.Polyline
         Dim l As Line = (New Line(LeftLine.FromPoint, LeftLine.ToPoint, "").WithZ(Floor.Elevation + Wall.Elevation + Elevation + Height))
         If Wall.InteriorLine Is Nothing Then Return Nothing
         Dim projected = l.ProjectOn(Wall.InteriorLine)?.WithZ(l.FromPoint.Z)
@@ -748,18 +748,18 @@ Public MustInherit Class Opening
         Return GetPolyline(projected, l)
     End Function
 
-    Private Function GetSideThermalBridgesPolylines() As Polyline()
+    Private Function GetSideThermalBridgesPolylines() As Geometry.Polyline()
         ' Vertical edges from 0 to Height, then lifted by the absolute base level. l1 and pi1 are
         ' the two faces of the same jamb, because RightLine is inverted.
         Dim l1 = (New Line(LeftLine.FromPoint, LeftLine.FromPoint.WithExtraZ(Height), "")).WithExtraZ(Floor.Elevation + Wall.Elevation + Elevation)
         Dim pi1 = (New Line(RightLine.ToPoint, RightLine.ToPoint.WithExtraZ(Height), "")).WithExtraZ(Floor.Elevation + Wall.Elevation + Elevation)
         Dim l2 = (New Line(LeftLine.ToPoint, LeftLine.ToPoint.WithExtraZ(Height), "")).WithExtraZ(Floor.Elevation + Wall.Elevation + Elevation)
         Dim pi2 = (New Line(RightLine.FromPoint, RightLine.FromPoint.WithExtraZ(Height), "")).WithExtraZ(Floor.Elevation + Wall.Elevation + Elevation)
-        Return New Polyline() {GetPolyline(pi1, l1), GetPolyline(pi2, l2)}
+        Return New Geometry.Polyline() {GetPolyline(pi1, l1), GetPolyline(pi2, l2)}
     End Function
 
-    Private Function GetThermalBridges3dPolylines() As IEnumerable(Of Polyline)
-        Dim p As New List(Of Polyline)
+    Private Function GetThermalBridges3dPolylines() As IEnumerable(Of Geometry.Polyline)
+        Dim p As New List(Of Geometry.Polyline)
         If HasBaseThermalBridge() Then p.Add(GetBaseThermalBridgePolyline())
         If HasTopThermalBridge() Then p.Add(GetTopThermalBridgePolyline())
         If HasSideThermalBridges() Then p.AddRange(GetSideThermalBridgesPolylines())

@@ -74,7 +74,7 @@ Public Class Overlap
     End Function
 End Class
 
-Public Class PolylineElement
+Public Class Polyline
     Inherits Element
     Implements IHasResources, INeedsInitialization
 

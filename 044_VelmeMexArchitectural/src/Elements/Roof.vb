@@ -26,8 +26,8 @@ Public Class Roof
     Private _ConstructionType As New ObjectReference
     Private _Color As New TColor(0, 0, 0, 0, True, "", "", "", SchemaInfo.PropType.Color, "")
     Private _Transparency As New TDouble(0, "", "N0", 0, 100, 10D, "", "", True, "Cat_General", SchemaInfo.PropType.Number, False, "")
-    Private _InputPolyline As New Polyline
-    Private _OffsetPolyline As New Polyline
+    Private _InputPolyline As New Geometry.Polyline
+    Private _OffsetPolyline As New Geometry.Polyline
     Private _Offset As New TDoubleU(0, 801, "", "N2", Decimal.MinValue, Decimal.MaxValue, 0.1, "", "", True, "Cat_General", SchemaInfo.PropType.Number, False, "")
     Private _Faces As New TList(Of RoofFace)
     Public VolumePolyface As vdPolyface
@@ -39,7 +39,7 @@ Public Class Roof
     Sub New()
     End Sub
 
-    Public Sub New(ByVal roofType As String, ByVal roofState As String, ByVal name As String, ByVal floor As Floor, ByVal faces As IEnumerable(Of RoofFace), ByVal inputPolyline As Polyline, ByVal offset As Double, ByVal offsetPolyline As Polyline, slopeDegrees As Double, constructionType As ConstructionType, ByVal color As Color)
+    Public Sub New(ByVal roofType As String, ByVal roofState As String, ByVal name As String, ByVal floor As Floor, ByVal faces As IEnumerable(Of RoofFace), ByVal inputPolyline As Geometry.Polyline, ByVal offset As Double, ByVal offsetPolyline As Geometry.Polyline, slopeDegrees As Double, constructionType As ConstructionType, ByVal color As Color)
         Type = roofType
         State = roofState
         Me.Offset = offset
@@ -138,20 +138,20 @@ Public Class Roof
         End Get
     End Property
 
-    Public Property InputPolyline As Polyline
+    Public Property InputPolyline As Geometry.Polyline
         Get
             Return _InputPolyline
         End Get
-        Set(value As Polyline)
+        Set(value As Geometry.Polyline)
             _InputPolyline = value
         End Set
     End Property
 
-    Public Property OffsetPolyline As Polyline
+    Public Property OffsetPolyline As Geometry.Polyline
         Get
             Return Me._OffsetPolyline
         End Get
-        Set(value As Polyline)
+        Set(value As Geometry.Polyline)
             Me._OffsetPolyline = value
         End Set
     End Property
@@ -248,7 +248,7 @@ Public Class Roof
 
     Public Overrides Sub UpdateGeometry(Optional Args As Object = Nothing)
         ' The box comes from the offset outline alone, and IsPointInside relies on it.
-        _BoundingBox = New Box(New Polyline() {OffsetPolyline})
+        _BoundingBox = New Box(New Geometry.Polyline() {OffsetPolyline})
         VolumePolyface = GetVolumePolyface()
     End Sub
 
@@ -313,7 +313,7 @@ Public Class Roof
 
     Public Overrides Function GetOutline(ByVal Document As VectorDraw.Professional.vdObjects.vdDocument, ByVal color As System.Drawing.Color, ByVal mouseDownPoint As aPoint) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         Dim lst As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
-        lst.Add(OffsetPolyline.ToVdPolyline(Document, color, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
+        lst.Add(OffsetPolyline.ToVdPolyline(Document, color, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
         Return lst
     End Function
 
@@ -362,7 +362,7 @@ Public Class Roof
 
         ' The dashed input outline is drawn only for a positive offset.
         If Me.Offset > 0 Then
-            Dim outline As vdPolyline = Me.InputPolyline.ToVdPolyline(Document, Me.Color, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing)
+            Dim outline As vdPolyline = Me.InputPolyline.ToVdPolyline(Document, Me.Color, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing)
             outline.LineType = Document.LineTypes.FindName("DASHED")
             result.Figures.Add(outline)
         End If
@@ -372,7 +372,7 @@ Public Class Roof
     Private Function GetMarkRoofAsSelectedFigures(document As vdDocument) As vdFigure()
         ' The selection marks are flattened to Z 0 whatever the roof height.
         Dim polylines = Faces.Select(Function(f) f.ToPolyline.WithZ(0))
-        Dim handledPolylines = polylines.Select(Function(p) p.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing)).ToList
+        Dim handledPolylines = polylines.Select(Function(p) p.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing)).ToList
         handledPolylines.ForEach(Sub(p) Sketcher2D.MarkPolylineAsSelected(p))
         Return handledPolylines.ToArray
     End Function
@@ -410,7 +410,7 @@ Public Class Roof
         For Each face In Faces
             Dim faces3D = face.To3DFaces(Document, Nothing, 0)
 
-            figures.Add(face.ToPolyline.ToVdPolyline(Document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
+            figures.Add(face.ToPolyline.ToVdPolyline(Document, Nothing, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
 
             For Each f In faces3D
                 facePolyface.Add3dFace(f, True)
@@ -431,7 +431,7 @@ Public Class Roof
         If HasBase Then
             ' The base sits at the lowest face point.
             Dim hs = HeightSpan.FromPoints(Faces.SelectMany(Function(f) f.Points).ToArray)
-            figures.Add(OffsetPolyline.WithZ(hs.Bottom).ToVdPolyline(Document, Color, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Color, False, "", Nothing))
+            figures.Add(OffsetPolyline.WithZ(hs.Bottom).ToVdPolyline(Document, Color, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Color, False, "", Nothing))
         End If
 
         facePolyface.PenColor.SystemColor = Color
@@ -452,8 +452,8 @@ Public Class Roof
         Dim figures As New List(Of vdFigure)
         Dim lineColor As Color = If(selected, Color.FromArgb(0, 255, 0), Color.Gray)
         For Each f In Faces
-            figures.Add(f.ToPolyline.ToVdPolyline(Document, lineColor, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
-            figures.Add(f.ToPolyline.WithExtraZ(Thickness).ToVdPolyline(Document, lineColor, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
+            figures.Add(f.ToPolyline.ToVdPolyline(Document, lineColor, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
+            figures.Add(f.ToPolyline.WithExtraZ(Thickness).ToVdPolyline(Document, lineColor, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
             ' One vertical line per face, at the start point of its edge, marks the thickness in
             ' wireframe.
             Dim el As New Line(f.Edge.FromPoint, f.Edge.FromPoint.WithExtraZ(Thickness), "")
@@ -467,7 +467,7 @@ Public Class Roof
         Dim colorStrong As Color = Color.Black
         Dim colorWeak As Color = Color.LightGray
 
-        Dim vd = InputPolyline.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing)
+        Dim vd = InputPolyline.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing)
         ' The flag is set explicitly so the outline can be filled when selected.
         vd.Flag = VdConstPlineFlag.PlFlagCLOSE
         vd.PenColor.SystemColor = colorStrong

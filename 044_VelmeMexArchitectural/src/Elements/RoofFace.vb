@@ -82,7 +82,7 @@ Public Class RoofFace
     End Function
 
     Public Function GetPlaneRay(Optional length As Double = 1) As Line
-        Dim pl As Polyline = ToPolyline()
+        Dim pl As Geometry.Polyline = ToPolyline()
         Dim ma As New Matrix()
 
         ' Order matters: move the edge start to the origin, turn the edge onto X, then tilt by the
@@ -123,7 +123,7 @@ Public Class RoofFace
             Next
             l.Add(dd)
         ElseIf _Points.Count >= 3 Then
-            Dim pl As Polyline = ToPolyline()
+            Dim pl As Geometry.Polyline = ToPolyline()
             pl.IsClosed = True
             Dim cw As Boolean = pl.IsClockwise()
             Dim vd As vdPolyline = pl.ToVdPolyline

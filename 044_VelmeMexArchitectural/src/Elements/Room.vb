@@ -18,7 +18,7 @@ Namespace Elements
 
 #Region "Fields"
         Protected _Flat As New ObjectReference
-        Protected _Polyline As New Polyline
+        Protected _Polyline As New Geometry.Polyline
         Protected _Color As New TColor(Drawing.Color.Orange, True, "", "", "Cat_Appearance", SchemaInfo.PropType.Color, "")
         Protected _TextPoint As New Point
         Protected _TextHeight As New TDoubleU(0.1, VelmeMexUnit.m, "", "N2", 0, Decimal.MaxValue, 0.01D, "", "", True, "Cat_Text", SchemaInfo.PropType.Number, False, "")
@@ -173,11 +173,11 @@ Namespace Elements
             End Get
         End Property
 
-        Public Property Polyline As Polyline
+        Public Property Polyline As Geometry.Polyline
             Get
                 Return _Polyline
             End Get
-            Set(value As Polyline)
+            Set(value As Geometry.Polyline)
                 ' Replacing the outline does not update Volume or the boxes. Callers need Height
                 ' or UpdateGeometry for that.
                 _Polyline = value
@@ -284,7 +284,7 @@ Namespace Elements
 
         End Sub
 
-        Public Sub New(name As String, floor As Floor, polyline As Polyline)
+        Public Sub New(name As String, floor As Floor, polyline As Geometry.Polyline)
             Me.Name = name
             Me.Floor = floor
             Me.Polyline = polyline
@@ -410,7 +410,7 @@ Namespace Elements
             Return (BoundingBox.IsPointInside(p, 0) AndAlso Polyline.Includes(p)) OrElse (LegendVisible AndAlso _LegendBoundingBox.IsPointInside(p, 0))
         End Function
 
-        Public Overrides Function Overlaps(other As Element) As Polyline
+        Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
             Return Nothing
         End Function
 

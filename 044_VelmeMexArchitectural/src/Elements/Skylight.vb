@@ -31,7 +31,7 @@ Public Class Skylight
     ''' Roof and Face must be assigned before UpdateGeometry, because it derives the interior
     ''' polyline from the face's inward vector and the roof thickness.
     ''' </summary>
-    Public Sub New(name As String, polyline As Polyline, openingType As OpeningType, roof As Roof, face As RoofFace)
+    Public Sub New(name As String, polyline As Geometry.Polyline, openingType As OpeningType, roof As Roof, face As RoofFace)
         Me.Name = name
         Me.ExteriorPolyline = polyline
         Me.OpeningType = openingType
@@ -46,7 +46,7 @@ Public Class Skylight
     ''' Slab must be assigned before UpdateGeometry, because the interior polyline is the exterior
     ''' lowered by the slab thickness.
     ''' </summary>
-    Public Sub New(name As String, polyline As Polyline, openingType As OpeningType, slab As Slab)
+    Public Sub New(name As String, polyline As Geometry.Polyline, openingType As OpeningType, slab As Slab)
         Me.Name = name
         Me.ExteriorPolyline = polyline
         Me.OpeningType = openingType
@@ -69,15 +69,15 @@ Public Class Skylight
     ''' Each opening at an inclined or horizontal roof area will be represented representationally by a tilted rectangle representing the position of the opening within the roof area. If the IfcSkylight is part of IfcSlab then it is represented horizontally. The opening is semantically determined by its height, width, and the thermal properties of the material set of related IfcSkylightType or of the material assigned to the IfcSkylight by relating the latter with it.
     ''' </para>
     ''' </remarks>
-    Public Property ExteriorPolyline As Polyline
+    Public Property ExteriorPolyline As Geometry.Polyline
 
 
     ''' <summary>
     ''' Gets the polyline for this skylight, describing the plane of its 'inner' boundary, which typically defines the   aperture resulting from the difference between this skylight and an opening, e.g. a hole inside a slab or roof.   However, this polyline may also belong to a window that can be opened. It is guaranteed to be coplanar with a slab or   roofface; if the latter is the case, then it is precisely the described lying on the roofface (i.e. skylight is at the   roof) or at a parallel plane at a distance given by the thickness of the roof (i.e. skylight is at an attic floor).
     ''' </summary>
-    Public ReadOnly Property InteriorPolyline As Polyline
+    Public ReadOnly Property InteriorPolyline As Geometry.Polyline
         Get
-            Return DirectCast(_interiorPolyline, Polyline)
+            Return DirectCast(_interiorPolyline, Geometry.Polyline)
         End Get
     End Property
 
@@ -132,7 +132,7 @@ Public Class Skylight
         Dim figures As New List(Of vdFigure)
 
         If selected Then
-            figures.Add(ExteriorPolyline.ToVdPolyline(Document, Color.FromArgb(0, 255, 0), VdConstLineWeight.lnWt100, Polyline.ClosedFlagArgument.Closed, Color.FromArgb(0, 200, 0)))
+            figures.Add(ExteriorPolyline.ToVdPolyline(Document, Color.FromArgb(0, 255, 0), VdConstLineWeight.lnWt100, Geometry.Polyline.ClosedFlagArgument.Closed, Color.FromArgb(0, 200, 0)))
         Else
             figures.Add(ExteriorPolyline.ToVdPolyline(Document))
         End If
@@ -155,7 +155,7 @@ Public Class Skylight
 
         ' The face is lifted 0.01 in Z above the exterior outline.
         Dim figures As New List(Of vdFigure) From {
-            ExteriorPolyline.Copy.WithExtraZ(0.01).ToVdPolyline(Document, color, VdConstLineWeight.lnWt000, Polyline.ClosedFlagArgument.Closed, color, True)
+            ExteriorPolyline.Copy.WithExtraZ(0.01).ToVdPolyline(Document, color, VdConstLineWeight.lnWt000, Geometry.Polyline.ClosedFlagArgument.Closed, color, True)
         }
 
         If MustSketchThermalBridges Then
@@ -270,7 +270,7 @@ Public Class Skylight
 
         Dim polylines = GetThermalBridges3dPolylines()
         ' Null entries are dropped before drawing.
-        Dim nonNullPolylines As List(Of Polyline) = polylines.Where(Function(p) Not p Is Nothing).ToList
+        Dim nonNullPolylines As List(Of Geometry.Polyline) = polylines.Where(Function(p) Not p Is Nothing).ToList
         Dim color As Color = If(selected, Color.FromArgb(0, 255, 0), Color.Magenta)
 
         ' Each bridge is drawn twice, as a filled face and as a heavy outline.
@@ -281,15 +281,15 @@ Public Class Skylight
     End Function
 
 
-    Public Function GetThermalBridges3dPolylines() As IEnumerable(Of Polyline)
+    Public Function GetThermalBridges3dPolylines() As IEnumerable(Of Geometry.Polyline)
         ' This uses the same offset as UpdateGeometry: the face's inward vector for a roof, or
         ' straight down by the slab thickness. One of Face or Slab must be set.
         Dim normal = If(Not Face Is Nothing,
                         Face.GetInwardsVector(Roof.Thickness),
                         New Line(New Point(0, 0, 0), New Point(0, 0, -Slab.Thickness)))
-        Return GetThermalBridgeLines().Select(Function(exteriorLine) As Polyline
+        Return GetThermalBridgeLines().Select(Function(exteriorLine) As Geometry.Polyline
                                                   Dim interiorLine = exteriorLine.GetDisplaced3d(normal)
-                                                  Return Polyline.FromTwoParallelLines(exteriorLine, interiorLine)
+                                                  Return Geometry.Polyline.FromTwoParallelLines(exteriorLine, interiorLine)
                                               End Function)
     End Function
 

@@ -23,11 +23,11 @@ Public Class Slab
     Private _Elevation As New TDoubleU(0, Global.VelmeMex.Units.Length.cm, , "N3", Min:= -10, Max:=10, Increment:=0.1, Category:="Cat_General", Comments:="Το υψόμετρο του τοίχου. Σχετικό με το υψόμετρο του ορόφου.")
     Private _ConstructionType As New ObjectReference
 
-    Private _OuterPolyline As New Polyline
-    Private _Holes As New TList(Of Polyline)
+    Private _OuterPolyline As New Geometry.Polyline
+    Private _Holes As New TList(Of Geometry.Polyline)
     Private _IsInterior As New TBoolean(False, Comments:="Ενδιάμεση πλάκα. Αν είναι αληθές τότε οι οριζόντιες επιφάνειες που προκύπουν σημαίνονται ως μη συμμετέχουσες.", Category:="Cat_General", PropertyType:=SchemaInfo.PropType.VisibleProperty, Format:="YesNo")
 
-    Private _GroundContacts As New TList(Of Polyline)
+    Private _GroundContacts As New TList(Of Geometry.Polyline)
     Private _DepthZ As New TDoubleU(0, Global.VelmeMex.Units.Length.cm, , "N3", Min:=0, Max:=100, Increment:=0.1, Category:="Cat_General")  'Το βάθος προέκτασής της στο έδαφος
 
     Private _GroundHatchPattern As New TString("CROSS")
@@ -61,7 +61,7 @@ Public Class Slab
     ''' Outline and holes start empty; UpdateGeometry must run once the outline is filled.
     ''' </summary>
     Public Sub New(name As String, constructionType As ConstructionType, elevation As Double, floor As Floor)
-        _OuterPolyline = New Polyline
+        _OuterPolyline = New Geometry.Polyline
         _OuterPolyline.NumberVertexTags("")
         Me.Name = name
         _Elevation.Value = elevation
@@ -223,7 +223,7 @@ Public Class Slab
             For Each v As Vertex In _OuterPolyline.Vertexes
                 v.Z = value
             Next
-            For Each h As Polyline In Holes
+            For Each h As Geometry.Polyline In Holes
                 For Each v As Vertex In h.Vertexes
                     v.Z = value
                 Next
@@ -248,7 +248,7 @@ Public Class Slab
         End Get
     End Property
 
-    Public ReadOnly Property OuterPolyline As Polyline
+    Public ReadOnly Property OuterPolyline As Geometry.Polyline
         Get
             Return _OuterPolyline
         End Get
@@ -274,13 +274,13 @@ Public Class Slab
     End Function
 
 
-    Public ReadOnly Property Holes As IList(Of Polyline)
+    Public ReadOnly Property Holes As IList(Of Geometry.Polyline)
         Get
             Return _Holes
         End Get
     End Property
 
-    Public ReadOnly Property GroundContacts As IList(Of Polyline)
+    Public ReadOnly Property GroundContacts As IList(Of Geometry.Polyline)
         Get
             Return _GroundContacts
         End Get
@@ -312,7 +312,7 @@ Public Class Slab
                 gripList(gripList.Count - 1).ExtraProperties = le
             Next
 
-            For Each h As Polyline In Holes
+            For Each h As Geometry.Polyline In Holes
                 For Each le As Line In h.LineSegments
                     gripList.Add(New aPoint(le.FromPoint, Me, aPoint.PointType.PolylinePoint))
                     gripList.Add(New aPoint(le.MidPoint, Me, aPoint.PointType.PolylineEdgePoint))
@@ -320,7 +320,7 @@ Public Class Slab
                 Next
             Next
 
-            For Each gc As Polyline In _GroundContacts
+            For Each gc As Geometry.Polyline In _GroundContacts
                 For Each le In gc.LineSegments
                     gripList.Add(New aPoint(le.FromPoint, Me, aPoint.PointType.PolylinePoint))
                     gripList.Add(New aPoint(le.MidPoint, Me, aPoint.PointType.PolylineEdgePoint))
@@ -381,7 +381,7 @@ Public Class Slab
         Return BoundingBox.IsPointInside(p, 0) AndAlso OuterPolyline.Includes(p) AndAlso Not Holes.Any(Function(h) h.Includes(p))
     End Function
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 
@@ -405,10 +405,10 @@ Public Class Slab
    
     Public Overrides Function GetOutline(Document As vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As List(Of vdFigure)
         Dim pls As New List(Of vdFigure)
-        pls.Add(OuterPolyline.ToVdPolyline(Document, color, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed))
+        pls.Add(OuterPolyline.ToVdPolyline(Document, color, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.Closed))
         If Holes.Count > 0 Then
-            For Each h As Polyline In Holes
-                pls.Add(h.ToVdPolyline(Document, color, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed))
+            For Each h As Geometry.Polyline In Holes
+                pls.Add(h.ToVdPolyline(Document, color, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.Closed))
             Next
         End If
         Return pls
@@ -426,15 +426,15 @@ Public Class Slab
         ' boundary curves of the same hatch.
         ph.PolyCurves.AddItem(outer)
         ' This sequence is lazy and is enumerated twice below, so GetSkylights runs twice.
-        Dim holesAndSkylights As IEnumerable(Of Polyline) = Holes.Concat(GetSkylights().Select(Function(sk) sk.ExteriorPolyline))
+        Dim holesAndSkylights As IEnumerable(Of Geometry.Polyline) = Holes.Concat(GetSkylights().Select(Function(sk) sk.ExteriorPolyline))
         outerList.AddRange(holesAndSkylights.Select(Function(p) p.ToVdPolyline))
-        For Each p As Polyline In holesAndSkylights
+        For Each p As Geometry.Polyline In holesAndSkylights
             Dim c As New vdCurves
             c.AddItem(p.ToVdPolyline)
             ph.PolyCurves.AddItem(c)
             c = New vdCurves
         Next
-        For Each gc As Polyline In GroundContacts
+        For Each gc As Geometry.Polyline In GroundContacts
             outerList.Add(gc.ToVdPolyline)
             Dim c As New vdCurves
             c.AddItem(gc.ToVdPolyline)
@@ -472,7 +472,7 @@ Public Class Slab
         outerList.ForEach(Sub(p) p.LineWeight = -1)
         s.Figures.AddRange(outerList)
         ' Ground contacts also get their own hatch figure, drawn after the slab hatch.
-        For Each gc As Polyline In GroundContacts
+        For Each gc As Geometry.Polyline In GroundContacts
             Dim f As vdPolyline = gc.ToVdPolyline(Document)
             f.HatchProperties = New vdHatchProperties
             f.HatchProperties.FillMode = VdConstFill.VdFillModeHatch
@@ -582,7 +582,7 @@ Public Class Slab
     Private Function GetRender3dFigures(document As vdDocument, selected As Boolean) As IEnumerable(Of vdFigure)
         Dim pls As New List(Of vdFigure)
 
-        Dim outline As vdPolyline = OuterPolyline.ToVdPolyline(document, Color.Black, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)
+        Dim outline As vdPolyline = OuterPolyline.ToVdPolyline(document, Color.Black, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.Closed)
         outline.Flag = VdConstPlineFlag.PlFlagCLOSE
         outline.ExtrusionVector = New VectorDraw.Geometry.Vector(0, 0, 1)
         For Each v As VectorDraw.Geometry.Vertex In outline.VertexList
@@ -615,7 +615,7 @@ Public Class Slab
 
         End If
 
-        For Each p As Polyline In Holes.Concat(GetSkylights().Select(Function(sk) sk.ExteriorPolyline.Copy.WithZ(0)))
+        For Each p As Geometry.Polyline In Holes.Concat(GetSkylights().Select(Function(sk) sk.ExteriorPolyline.Copy.WithZ(0)))
             Dim s As New vdCurves
             Dim hole As vdPolyline = p.ToVdPolyline()
             hole.Flag = VdConstPlineFlag.PlFlagCLOSE
@@ -626,7 +626,7 @@ Public Class Slab
             ph.PolyCurves.AddItem(s)
         Next
 
-        For Each p As Polyline In GroundContacts
+        For Each p As Geometry.Polyline In GroundContacts
             Dim s As New vdCurves
             Dim gc As vdPolyline = p.ToVdPolyline()
             gc.Flag = VdConstPlineFlag.PlFlagCLOSE
@@ -641,10 +641,10 @@ Public Class Slab
         If selected Then ph.PenColor.SystemColor = Color.LightGreen
         pls.Add(ph)
 
-        For Each p As Polyline In GroundContacts
+        For Each p As Geometry.Polyline In GroundContacts
             Dim phGc As New vdPolyhatch(document)
             Dim s As New vdCurves
-            Dim gc As vdPolyline = p.ToVdPolyline(document, Color.Black, OverrideClosedflag:=Polyline.ClosedFlagArgument.Closed)
+            Dim gc As vdPolyline = p.ToVdPolyline(document, Color.Black, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.Closed)
             gc.Flag = VdConstPlineFlag.PlFlagCLOSE
             For Each v As VectorDraw.Geometry.Vertex In gc.VertexList
                 v.z += Floor.Elevation
@@ -666,12 +666,12 @@ Public Class Slab
 
     Private Function GetWireframeFigures(document As vdDocument) As List(Of vdFigure)
         Dim pls As New List(Of vdFigure)
-        For Each c As Polyline In Holes.Concat({OuterPolyline})
-            Dim bottom As vdPolyline = c.ToVdPolyline(document, Color.LightGray, OverrideClosedflag:=Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation)
+        For Each c As Geometry.Polyline In Holes.Concat({OuterPolyline})
+            Dim bottom As vdPolyline = c.ToVdPolyline(document, Color.LightGray, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation)
             pls.Add(bottom)
             ' Both outlines come from the same polyline, so vertex i of the bottom matches vertex
             ' i of the top for the vertical edges.
-            Dim topOutline As vdPolyline = c.ToVdPolyline(document, Color.LightGray, OverrideClosedflag:=Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation + Thickness)
+            Dim topOutline As vdPolyline = c.ToVdPolyline(document, Color.LightGray, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.OpenedByVertexes).WithZ(Floor.Elevation + Thickness)
             pls.Add(topOutline)
 
             For i As Integer = 0 To bottom.VertexList.Count - 1
@@ -696,7 +696,7 @@ Public Class Slab
         Dim ph As New vdPolyhatch(document)
         ph.PolyCurves.AddItem(c)
 
-        For Each p As Polyline In Holes
+        For Each p As Geometry.Polyline In Holes
             Dim hole As vdPolyline = p.ToVdPolyline()
             For Each v As VectorDraw.Geometry.Vertex In hole.VertexList
                 v.z += Floor.Elevation
@@ -707,7 +707,7 @@ Public Class Slab
             c = New vdCurves
         Next
 
-        For Each p As Polyline In GroundContacts
+        For Each p As Geometry.Polyline In GroundContacts
             Dim gc As vdPolyline = p.ToVdPolyline()
             For Each v As VectorDraw.Geometry.Vertex In gc.VertexList
                 v.z += Floor.Elevation
@@ -732,7 +732,7 @@ Public Class Slab
         pls.Add(ph)
 
         '------------------------ground contacts ----------------------------
-        For Each p As Polyline In GroundContacts
+        For Each p As Geometry.Polyline In GroundContacts
             Dim hatchedPolyline As vdPolyline = p.ToVdPolyline(document)
             For Each v As VectorDraw.Geometry.Vertex In hatchedPolyline.VertexList
                 v.z += Floor.Elevation
@@ -817,7 +817,7 @@ Public Class Slab
         End Set
     End Property
 
-    Public Function GetAllPolylines() As IEnumerable(Of Polyline)
+    Public Function GetAllPolylines() As IEnumerable(Of Geometry.Polyline)
         Return {OuterPolyline}.Concat(Holes).Concat(GroundContacts).Concat(GetSkylights.Select(Function(s) s.ExteriorPolyline))
     End Function
 
@@ -840,11 +840,11 @@ Public Class Slab
 
     Private Iterator Function GetNewRender3dFigures(document As vdDocument, selected As Boolean) As IEnumerable(Of vdFigure)
         Dim fillColor As Color = GetColor(selected)
-        Dim outer As Polyline = OuterPolyline.Copy.WithExtraZ(Floor.Elevation)
+        Dim outer As Geometry.Polyline = OuterPolyline.Copy.WithExtraZ(Floor.Elevation)
         ' Holes carry the slab elevation in Z, so adding the floor elevation gives absolute
         ' height, e.g. 0.2 + 3.0 = 3.2. Skylight outlines belong to another element, so their Z is
         ' set straight to AbsoluteBottom instead.
-        Dim innerPolylines As IEnumerable(Of Polyline) = Holes.Select(Function(h) h.Copy.WithExtraZ(Floor.Elevation)).Concat(GetSkylights().Select(Function(s) s.ExteriorPolyline.Copy.WithZ(AbsoluteBottom)))
+        Dim innerPolylines As IEnumerable(Of Geometry.Polyline) = Holes.Select(Function(h) h.Copy.WithExtraZ(Floor.Elevation)).Concat(GetSkylights().Select(Function(s) s.ExteriorPolyline.Copy.WithZ(AbsoluteBottom)))
         Dim ph As vdPolyhatch = CommonSketches.GetHorizontalPolyhatch(document, fillColor, outer, innerPolylines)
         ph.Thickness = ConstructionType.Thickness
         Yield ph
@@ -854,12 +854,12 @@ Public Class Slab
         Next
     End Function
 
-    Private Iterator Function GetGroundContactFigures(document As vdDocument, selected As Boolean, groundPolyline As Polyline) As IEnumerable(Of vdFigure)
+    Private Iterator Function GetGroundContactFigures(document As vdDocument, selected As Boolean, groundPolyline As Geometry.Polyline) As IEnumerable(Of vdFigure)
         Dim contactColor As Color = If(selected, Color.Orange, Color.Brown)
         ' The two outlines sit 0.001 below the bottom face and 0.001 above the top face, so they
         ' never coincide with the slab's own faces.
-        Yield groundPolyline.Copy.WithZ(AbsoluteBottom - 0.001).ToVdPolyline(document, contactColor, , Polyline.ClosedFlagArgument.Closed, contactColor)
-        Yield groundPolyline.Copy.WithZ(AbsoluteTop + 0.001).ToVdPolyline(document, contactColor, , Polyline.ClosedFlagArgument.Closed, contactColor)
+        Yield groundPolyline.Copy.WithZ(AbsoluteBottom - 0.001).ToVdPolyline(document, contactColor, , Geometry.Polyline.ClosedFlagArgument.Closed, contactColor)
+        Yield groundPolyline.Copy.WithZ(AbsoluteTop + 0.001).ToVdPolyline(document, contactColor, , Geometry.Polyline.ClosedFlagArgument.Closed, contactColor)
     End Function
 End Class
 

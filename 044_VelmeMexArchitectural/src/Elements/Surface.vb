@@ -25,8 +25,8 @@ Public Class Surface
     ''' </summary>
     Private _guid As Guid = System.Guid.NewGuid()
     Private _Label As New TString()
-    Private _OuterPolyline As New Polyline()
-    Private _InnerPolylines As New TList(Of Polyline)()
+    Private _OuterPolyline As New Geometry.Polyline()
+    Private _InnerPolylines As New TList(Of Geometry.Polyline)()
     Private _ContactType As New TInteger(0)
     Private _HeatingType As New TInteger(SurfaceHeatingType.Undefined)
     Private _CoolingType As New TInteger(SurfaceCoolingType.Undefined)
@@ -106,19 +106,19 @@ Public Class Surface
             _Label.Value = Value
         End Set
     End Property
-    Public Property OuterPolyline As Polyline
+    Public Property OuterPolyline As Geometry.Polyline
         Get
             Return _OuterPolyline
         End Get
-        Set(Value As Polyline)
+        Set(Value As Geometry.Polyline)
             _OuterPolyline = Value
         End Set
     End Property
-    Public Property InnerPolylines As IEnumerable(Of Polyline)
+    Public Property InnerPolylines As IEnumerable(Of Geometry.Polyline)
         Get
             Return _InnerPolylines
         End Get
-        Set(Value As IEnumerable(Of Polyline))
+        Set(Value As IEnumerable(Of Geometry.Polyline))
             ' The existing list is refilled instead of replaced, so Value must already be built
             ' and must not be this list or a lazy query over it. Such a value would be empty by
             ' the time AddRange reads it. Clone and Merge pass an array or list built beforehand.
@@ -542,25 +542,25 @@ Public Class Surface
     ''' <summary>
     ''' The tilts must match. Only vertical and horizontal surfaces are supported; others throw.
     ''' </summary>
-    Public Function GetProjectionOn(other As Surface) As Polyline
+    Public Function GetProjectionOn(other As Surface) As Geometry.Polyline
         If Not TiltType = other.TiltType Then Throw New Exception("Can't project incompatible tilt surfaces")
         If TiltType = SurfaceTiltType.Vertical Then Return GetVerticalProjectionOn(other)
         If TiltType = SurfaceTiltType.Horizontal Then Return GetHorizontalProjectionOn(other)
         Throw New Exception("Unsupported tilt type")
     End Function
-    Private Function GetVerticalProjectionOn(other As Surface) As Polyline
+    Private Function GetVerticalProjectionOn(other As Surface) As Geometry.Polyline
         Dim otherPlane As Plane = other.OuterPolyline.GetPlane()
         Dim projections As List(Of Point) = GetEdgeRays.Select(Function(er) otherPlane.GetIntersection(er)).Where(Function(p) p Is Nothing = False).ToList()
         ' Vertexes whose ray misses the plane are dropped. The result can therefore have fewer
         ' vertexes than the source, or be Nothing.
         If Not projections.Any Then Return Nothing
-        Return New Polyline(projections, True)
+        Return New Geometry.Polyline(projections, True)
     End Function
     ''' <summary>
     ''' The outline is only moved to the other surface's Z, not clipped to it.
     ''' </summary>
-    Private Function GetHorizontalProjectionOn(other As Surface) As Polyline
-        Dim projection = New Polyline(OuterPolyline.Vertexes).WithZ(other.OuterPolyline.Z)
+    Private Function GetHorizontalProjectionOn(other As Surface) As Geometry.Polyline
+        Dim projection = New Geometry.Polyline(OuterPolyline.Vertexes).WithZ(other.OuterPolyline.Z)
         projection.IsClosed = True
         Return projection
     End Function
@@ -573,7 +573,7 @@ Public Class Surface
         s.Owner = Owner
         Return s
     End Function
-    Public Function ClonedWith(outerPolyline As Polyline) As Surface
+    Public Function ClonedWith(outerPolyline As Geometry.Polyline) As Surface
         Dim s As Surface = Clone()
         s.OuterPolyline = outerPolyline
         s.Owner = Owner
@@ -894,9 +894,9 @@ Public Class Surface
         If surfaces.Select(Function(s) s.Element).Distinct.Count > 1 Then Throw New Exception("Can't merge surfaces that don't have the same element")
         If surfaces.Select(Function(s) s.ContactType).Distinct.Count > 1 Then Throw New Exception("Can't merge surfaces that don't have the same contact type")
         If surfaces.Select(Function(s) s.Room).Distinct.Count > 1 Then Throw New Exception("Can't merge surfaces that don't belong to the save room")
-        Dim outerPolylines As List(Of Polyline) = surfaces.Select(Function(s) s.OuterPolyline).ToList
+        Dim outerPolylines As List(Of Geometry.Polyline) = surfaces.Select(Function(s) s.OuterPolyline).ToList
         outerPolylines.ForEach(Sub(pm) pm.DebugDraw(Color.Yellow))
-        Dim mergedPolyline = Polyline.Merge(outerPolylines)
+        Dim mergedPolyline = Geometry.Polyline.Merge(outerPolylines)
         mergedPolyline.DebugDraw(Color.Red)
         ' The result is a Clone of the first surface. It carries that surface's label, types and
         ' angle, and it counts as user-added.
@@ -920,7 +920,7 @@ Public Class Surface
         Dim footprintMerged As Line = FootPrint.MergeWith(other.FootPrint)
         ' The rebuilt face uses this surface's own bottom and top, so the other's height span is
         ' ignored. Inner polylines and the other surface are left unchanged.
-        Dim faceMerged As Polyline = Polyline.GetFaceFromBaseLine(footprintMerged, OuterPolyline.HeightSpan.Bottom, OuterPolyline.HeightSpan.Top)
+        Dim faceMerged As Geometry.Polyline = Geometry.Polyline.GetFaceFromBaseLine(footprintMerged, OuterPolyline.HeightSpan.Bottom, OuterPolyline.HeightSpan.Top)
         OuterPolyline = faceMerged
     End Sub
     ''' <summary>
@@ -1472,7 +1472,7 @@ Public Class Surface
     ''' <summary>
     ''' Appends copies flattened to the outer polyline's Z. Existing inner polylines stay.
     ''' </summary>
-    Public Sub AddInnerPolylines(ParamArray polylines() As Polyline)
+    Public Sub AddInnerPolylines(ParamArray polylines() As Geometry.Polyline)
         _InnerPolylines.AddRange(polylines.Select(Function(p) p.Copy.WithZ(OuterPolyline.Z)))
     End Sub
     Public Sub ClearInnerPolylines()

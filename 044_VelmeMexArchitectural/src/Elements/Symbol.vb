@@ -145,7 +145,7 @@ Public Class Symbol
     Return BoundingBox.IsPointInside(p)
   End Function
 
-  Public Overrides Function Overlaps(other As Element) As Polyline
+  Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
     Return Nothing
   End Function
 

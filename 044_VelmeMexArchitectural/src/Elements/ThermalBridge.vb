@@ -187,11 +187,11 @@ Public Class ThermalBridge
             Return TSystem.Decimal.Round(Me._FromLine.Length3D, 2)
         End Get
     End Property
-    Public ReadOnly Property Polyline As Polyline
+    Public ReadOnly Property Polyline As Geometry.Polyline
         Get
             ' The corners run along FromLine and then back along ToLine. This order keeps the
             ' closed outline from crossing itself, as long as both lines point the same way.
-            Return New Polyline(True, Me.FromLine.FromPoint, Me.FromLine.ToPoint, Me.ToLine.ToPoint, Me.ToLine.FromPoint)
+            Return New Geometry.Polyline(True, Me.FromLine.FromPoint, Me.FromLine.ToPoint, Me.ToLine.ToPoint, Me.ToLine.FromPoint)
         End Get
     End Property
 
@@ -325,7 +325,7 @@ Public Class ThermalBridge
             Return d < Threshold
         End If
     End Function
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 

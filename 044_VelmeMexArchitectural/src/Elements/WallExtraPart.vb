@@ -20,18 +20,18 @@ Namespace Elements
         ''' <summary>
         ''' The top of the part. In a plan view only
         ''' </summary>
-        Private _Top As New Polyline
+        Private _Top As New Geometry.Polyline
 
         ''' <summary>
         ''' The base of the part. In a plan view only
         ''' </summary>
-        Private _Bottom As New Polyline
+        Private _Bottom As New Geometry.Polyline
 
         '**********************************************************************************************************************
         '* Wall sections
         '**********************************************************************************************************************
-        Private _Exterior As New Polyline
-        Private _Interior As New Polyline
+        Private _Exterior As New Geometry.Polyline
+        Private _Interior As New Geometry.Polyline
 
         '****************************************************************************************************
         '* Public Properties
@@ -46,25 +46,25 @@ Namespace Elements
             End Set
         End Property
 
-        Public ReadOnly Property Bottom As Polyline
+        Public ReadOnly Property Bottom As Geometry.Polyline
             Get
                 Return _Bottom
             End Get
         End Property
 
-        Public ReadOnly Property Top As Polyline
+        Public ReadOnly Property Top As Geometry.Polyline
             Get
                 Return _Top
             End Get
         End Property
 
-        Public ReadOnly Property Exterior As Polyline
+        Public ReadOnly Property Exterior As Geometry.Polyline
             Get
                 Return _Exterior
             End Get
         End Property
 
-        Public ReadOnly Property Interior As Polyline
+        Public ReadOnly Property Interior As Geometry.Polyline
             Get
                 Return _Interior
             End Get
@@ -82,7 +82,7 @@ Namespace Elements
         ''' The polylines are stored as given, without copies, so the caller's objects are shared.
         ''' Any of them may be Nothing.
         ''' </summary>
-        Public Sub New(bottom As Polyline, top As Polyline, exterior As Polyline, interior As Polyline)
+        Public Sub New(bottom As Geometry.Polyline, top As Geometry.Polyline, exterior As Geometry.Polyline, interior As Geometry.Polyline)
             MyBase.New
             _Bottom = bottom
             _Top = top
@@ -93,7 +93,7 @@ Namespace Elements
         ''' <summary>
         '''     Gets the exterior line of the wall section. Used in the ExteriorPolylines property of the wall!
         ''' </summary>
-        Friend Shared Function GetExteriorPolyline(bottom As Polyline, top As Polyline, wall As Wall) As Polyline
+        Friend Shared Function GetExteriorPolyline(bottom As Geometry.Polyline, top As Geometry.Polyline, wall As Wall) As Geometry.Polyline
             Dim exteriorLine As Line = wall.ExteriorLine
 
             ' Only segments longer than 0.05 in plan count. This drops vertical and very short
@@ -104,21 +104,21 @@ Namespace Elements
 
             ' The top segment is walked backwards so the loop goes bottom-from, bottom-to, top-to,
             ' top-from. When both segments run the same way, this ring does not cross itself.
-            Dim res As New Polyline(True, {bLine.FromPoint, bLine.ToPoint, tLine.ToPoint, tLine.FromPoint})
+            Dim res As New Geometry.Polyline(True, {bLine.FromPoint, bLine.ToPoint, tLine.ToPoint, tLine.FromPoint})
             Return res
         End Function
 
         ''' <summary>
         ''' Same as GetExteriorPolyline, but for the wall's interior line.
         ''' </summary>
-        Friend Shared Function GetInteriorPolyline(bottom As Polyline, top As Polyline, wall As Wall) As Polyline
+        Friend Shared Function GetInteriorPolyline(bottom As Geometry.Polyline, top As Geometry.Polyline, wall As Wall) As Geometry.Polyline
             Dim interiorLine As Line = wall.InteriorLine
 
             Dim bLine As Line = (From seg In bottom.LineSegments Where seg.Length2D > 0.05 AndAlso interiorLine.Contains(seg)).FirstOrDefault
             Dim tLine As Line = (From seg In top.LineSegments Where seg.Length2D > 0.05 AndAlso interiorLine.Contains(seg)).FirstOrDefault
             If bLine Is Nothing OrElse tLine Is Nothing Then Return Nothing
 
-            Dim res As New Polyline(True, {bLine.FromPoint, bLine.ToPoint, tLine.ToPoint, tLine.FromPoint})
+            Dim res As New Geometry.Polyline(True, {bLine.FromPoint, bLine.ToPoint, tLine.ToPoint, tLine.FromPoint})
             Return res
         End Function
 

@@ -86,7 +86,7 @@ Namespace Elements
 			' so it runs from the offset ToPoint back to the offset FromPoint. In that order the
 			' four points below go round the outline without the edges crossing.
 			_RightLine = lLine.GetDisplaced(lLine.Angle - PI / 2, Wall.Thickness).GetInverted
-			_Polyline = New Polyline({_FromPoint, _ToPoint, RightLine.FromPoint, RightLine.ToPoint})
+			_Polyline = New Geometry.Polyline({_FromPoint, _ToPoint, RightLine.FromPoint, RightLine.ToPoint})
 			_Polyline.IsClosed = true
 			BoundingBox.ExpandToInclude(Polyline)
 		End Sub
@@ -280,9 +280,9 @@ Namespace Elements
 		Protected Overrides Function GetFlatFigures(document As vdDocument, Selected As Boolean) As List(Of vdFigure)
 	        Dim Figures As New List(Of vdFigure)
 	        Dim elevation As Double = Floor.Elevation
-	        ' Z is set on a new Polyline built from the outline, not on the element's Polyline
+	        ' Z is set on a new Geometry.Polyline built from the outline, not on the element's Polyline
 	        ' itself.
-	        Dim pl As Polyline = New Polyline(Polyline)
+	        Dim pl As Geometry.Polyline = New Geometry.Polyline(Polyline)
 	        pl.Z = elevation
 	        Dim VDPolylineO As vdPolyline = pl.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing)
 	        VDPolylineO.PenColor.IsForGround = True

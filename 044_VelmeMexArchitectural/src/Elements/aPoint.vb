@@ -21,7 +21,7 @@ Public Class aPoint
     Public WallLine As Line
     Public Property SnappedToGuideline As Boolean
     Public Property SnappedGuidelines As New List(Of Line)
-    Public OffsetPolyline As Polyline
+    Public OffsetPolyline As Geometry.Polyline
     Public AdditionalFigures As New List(Of vdFigure)
     Public ExtraProperties As Object
     Private Shared _Strings As LocalizedStrings
@@ -52,7 +52,7 @@ Public Class aPoint
         If ap.WallLine IsNot Nothing Then WallLine = New Line(ap.WallLine)
         SnappedToGuideline = ap.SnappedToGuideline
         SnappedGuidelines.AddRange(ap.SnappedGuidelines)
-        If ap.OffsetPolyline IsNot Nothing Then OffsetPolyline = New Polyline(ap.OffsetPolyline)
+        If ap.OffsetPolyline IsNot Nothing Then OffsetPolyline = New Geometry.Polyline(ap.OffsetPolyline)
         AdditionalFigures.AddRange(ap.AdditionalFigures)
         ExtraProperties = ap.ExtraProperties
         HelperDistance = ap.HelperDistance

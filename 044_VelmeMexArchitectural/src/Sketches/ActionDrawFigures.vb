@@ -485,7 +485,7 @@ Namespace Sketches
                     vertices.Add(secondLine.ToPoint)
                     vertices.Add(secondLine.FromPoint)
 
-                    result.Add(New Polyline(vertices, False).ToVdPolyline(d, Nothing, Global.VectorDraw.Professional.Constants.VdConstLineWeight.VdLW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
+                    result.Add(New Geometry.Polyline(vertices, False).ToVdPolyline(d, Nothing, Global.VectorDraw.Professional.Constants.VdConstLineWeight.VdLW_0, Geometry.Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
 
             End Select
 

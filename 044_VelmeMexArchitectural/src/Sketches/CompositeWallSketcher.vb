@@ -90,7 +90,7 @@ Public Class CompositeWallSketcher
     Private Function GetThermalBridgeFigures(fromPoint As Point, toPoint As Point, code As String, psi As Double, Optional rotation As Double = 0,
                                              Optional zOffset As Double = 0.1, Optional xOffset As Double = 0, Optional yOffset As Double = 0) As vdFigure()
         ' The band runs along the edge and through the full wall thickness.
-        Dim pl = New Polyline(True, fromPoint, toPoint, toPoint.WithExtraY(wallThickness), fromPoint.WithExtraY(wallThickness))
+        Dim pl = New Geometry.Polyline(True, fromPoint, toPoint, toPoint.WithExtraY(wallThickness), fromPoint.WithExtraY(wallThickness))
         Dim plo = pl.ToVdPolyline(document, Color.Red)
         Dim face = pl.To3DFace(document, Color.Red)
 

@@ -56,7 +56,7 @@ Public Class GroundWallSketcher
             figures.Add(t)
             ' With no ground contact the null-conditional gives Nothing, so the opening is not
             ' flagged.
-            Dim intersection As Polyline = wallCalculator.GetGroundContactPolyline?.GetIntersection(p)
+            Dim intersection As Geometry.Polyline = wallCalculator.GetGroundContactPolyline?.GetIntersection(p)
             If intersection IsNot Nothing Then
                 names.Add(o.Name)
 
@@ -77,18 +77,18 @@ Public Class GroundWallSketcher
     Private Function GetWallGroundContactPolyline() As vdPolyline
         Dim groundContactPolyline = wallCalculator.GetGroundContactPolyline
         If groundContactPolyline Is Nothing Then Return Nothing
-        Dim res = groundContactPolyline.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Color.Brown, True)
+        Dim res = groundContactPolyline.ToVdPolyline(document, Nothing, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Color.Brown, True)
         ' The fill is made partly transparent so the wall hatch stays visible beneath it.
         res.HatchProperties.FillColor.AlphaBlending = 150
         Return res
     End Function
 
-    Private Function GetGroundPolyline() As Polyline
+    Private Function GetGroundPolyline() As Geometry.Polyline
         Dim lgo = wallCalculator.GroundLevelLine
         ' The ground fill always reaches 1 below the lowest of its two ends and the wall bottom.
         ' For example, with ends at -0.5 and 0.2 and a wall bottom at -2, minY is -3.
         Dim minY As Double = New List(Of Double) From {lgo.FromPoint.Y - 1, lgo.ToPoint.Y - 1, wallCalculator.Rectangle.Bottom - 1}.Min
-        Return New Polyline(True, {lgo.FromPoint, lgo.ToPoint, lgo.ToPoint.WithY(minY), lgo.FromPoint.WithY(minY)})
+        Return New Geometry.Polyline(True, {lgo.FromPoint, lgo.ToPoint, lgo.ToPoint.WithY(minY), lgo.FromPoint.WithY(minY)})
 
     End Function
 
@@ -110,7 +110,7 @@ Public Class GroundWallSketcher
 
     Private Iterator Function GetGroundFigures() As IEnumerable(Of vdFigure)
         Dim groundColor As Color = Color.FromArgb(230, 210, 210)
-        Dim groundPolyline As Polyline = GetGroundPolyline()
+        Dim groundPolyline As Geometry.Polyline = GetGroundPolyline()
         Dim ground As vdPolyline = groundPolyline.ToVdPolyline(document, groundColor, fillColor:=groundColor)
         ground.HatchProperties = New vdHatchProperties() With {.FillMode = VdConstFill.VdFillModePattern, .HatchPattern = document.HatchPatterns.FindName("AR-SAND"), .HatchScale = 0.005, .FillColor = New vdColor(Color.Brown), .FillBkColor = New vdColor(groundColor)}
         Yield ground

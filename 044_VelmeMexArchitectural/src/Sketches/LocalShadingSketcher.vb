@@ -84,21 +84,21 @@ Namespace Sketches
             Dim thita_deg As Double = 0.0
 
             'local variables for shading calculations per month
-            Dim overhang As Polyline = Nothing
-            Dim overhang_Solar As Polyline = Nothing
+            Dim overhang As Geometry.Polyline = Nothing
+            Dim overhang_Solar As Geometry.Polyline = Nothing
             Dim overhang_npc As Double = 0.0
 
             'local variables for shading fins calculations
-            Dim FinLeft As Polyline = Nothing
-            Dim FinLeft_Solar As Polyline = Nothing
+            Dim FinLeft As Geometry.Polyline = Nothing
+            Dim FinLeft_Solar As Geometry.Polyline = Nothing
             Dim FinLeft_npc As Double = 0.0
-            Dim FinRight As Polyline = Nothing
-            Dim FinRight_Solar As Polyline = Nothing
+            Dim FinRight As Geometry.Polyline = Nothing
+            Dim FinRight_Solar As Geometry.Polyline = Nothing
             Dim FinRight_npc As Double = 0.0
 
             'local variables for shading louvres calculations
-            Dim louvres As List(Of Polyline) = Nothing
-            Dim louvres_Solar As List(Of Polyline) = Nothing
+            Dim louvres As List(Of Geometry.Polyline) = Nothing
+            Dim louvres_Solar As List(Of Geometry.Polyline) = Nothing
             Dim louvres_total_npc As Double = 0.0
 
             'Calculate line marked path for trimming
@@ -108,7 +108,7 @@ Namespace Sketches
             ' is trimmed against it; fins and louvres are drawn as calculated.
             VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5), 0))
             VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5).PolarRight(b_max), 0))
-            Dim shadingPolygonRectMark As Polyline = New Polyline(VertexLinMark, False)
+            Dim shadingPolygonRectMark As Geometry.Polyline = New Geometry.Polyline(VertexLinMark, False)
 
             'loop for 24 hours of the day
             Dim solarHour As Integer = 1
@@ -213,12 +213,12 @@ Namespace Sketches
 
                     'draw louvres
                     If louvres IsNot Nothing Then
-                        For Each louv As Polyline In louvres
+                        For Each louv As Geometry.Polyline In louvres
                             louv.TransformBy(UntermosMatrix)
                             doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         Next
                         If louvres_Solar IsNot Nothing Then
-                            For Each louv As Polyline In louvres_Solar
+                            For Each louv As Geometry.Polyline In louvres_Solar
                                 louv.TransformBy(UntermosMatrix)
                                 doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Color.Gray, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                             Next
@@ -319,28 +319,28 @@ Namespace Sketches
             Dim thita_deg As Double = 0.0
 
             'local variables for shading calculations per month
-            Dim overhang As Polyline = Nothing
-            Dim overhang_Solar As Polyline = Nothing
+            Dim overhang As Geometry.Polyline = Nothing
+            Dim overhang_Solar As Geometry.Polyline = Nothing
             Dim overhang_npc As Double = 0.0
 
             'local variables for shading fins calculations
-            Dim FinLeft As Polyline = Nothing
-            Dim FinLeft_Solar As Polyline = Nothing
+            Dim FinLeft As Geometry.Polyline = Nothing
+            Dim FinLeft_Solar As Geometry.Polyline = Nothing
             Dim FinLeft_npc As Double = 0.0
-            Dim FinRight As Polyline = Nothing
-            Dim FinRight_Solar As Polyline = Nothing
+            Dim FinRight As Geometry.Polyline = Nothing
+            Dim FinRight_Solar As Geometry.Polyline = Nothing
             Dim FinRight_npc As Double = 0.0
 
             'local variables for shading louvres calculations
-            Dim louvres As List(Of Polyline) = Nothing
-            Dim louvres_Solar As List(Of Polyline) = Nothing
+            Dim louvres As List(Of Geometry.Polyline) = Nothing
+            Dim louvres_Solar As List(Of Geometry.Polyline) = Nothing
             Dim louvres_total_npc As Double = 0.0
 
             'Calculate line marked path for trimming
             Dim VertexLinMark As New Generic.List(Of Global.VelmeMex.Geometry.Vertex)
             VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5), 0))
             VertexLinMark.Add(New Global.VelmeMex.Geometry.Vertex(table_Point1.PolarDown(distBetwFirstAndLastRect - 5).PolarRight(b_max), 0))
-            Dim shadingPolygonRectMark As Polyline = New Polyline(VertexLinMark, False)
+            Dim shadingPolygonRectMark As Geometry.Polyline = New Geometry.Polyline(VertexLinMark, False)
 
             'loop for 12 months of the year
             Dim solarMonth As Integer = 1
@@ -436,12 +436,12 @@ Namespace Sketches
 
                     'draw louvres
                     If louvres IsNot Nothing Then
-                        For Each louv As Polyline In louvres
+                        For Each louv As Geometry.Polyline In louvres
                             louv.TransformBy(UntermosMatrix)
                             doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Nothing, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                         Next
                         If louvres_Solar IsNot Nothing Then
-                            For Each louv As Polyline In louvres_Solar
+                            For Each louv As Geometry.Polyline In louvres_Solar
                                 louv.TransformBy(UntermosMatrix)
                                 doc.CreatePline(True, VelmeMex.Drawings.Constants.PenColors.ciPEN8, 0, "0", louv.ToVdPolyline(Nothing).VertexList, Color.Gray, VelmeMex.Drawings.Constants.Hatches.ciHTNone, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1, "")
                             Next

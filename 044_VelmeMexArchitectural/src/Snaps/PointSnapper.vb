@@ -104,7 +104,7 @@ Namespace Snaps
     ''' Adds a number of PotentialSnapElement-Tries to the list of tries, to be tried out one-by-one until one
     ''' successfully returns a Point.
     ''' </summary>
-    Public Function TrySnapTo(polylines As IEnumerable(Of Polyline), Optional options As ArchitectualElementSnapOptions = ArchitectualElementSnapOptions.SnapToVertexesAndEdges,
+    Public Function TrySnapTo(polylines As IEnumerable(Of Geometry.Polyline), Optional options As ArchitectualElementSnapOptions = ArchitectualElementSnapOptions.SnapToVertexesAndEdges,
                           Optional color As Color = Nothing) As PointSnapper
       ' Vertex and edge lists are built here, at registration. Edits to the polylines after this
       ' call are not seen until the tries are cleared and registered again.

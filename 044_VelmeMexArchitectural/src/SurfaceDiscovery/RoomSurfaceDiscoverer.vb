@@ -228,7 +228,7 @@ Namespace SurfaceDiscovery
             ' Holes and skylight outlines are moved to the intersections' Z so the subtraction
             ' works in one plane. The check above guarantees FirstOrDefault is not Nothing here.
             Dim cavities = slab.Holes.Concat(slab.GetSkylights.Select(Function(s) s.ExteriorPolyline)).Select(Function(h) h.Copy.WithZ(intersections.FirstOrDefault.Z)).ToList
-            If cavities.Any Then intersections = Polyline.Subtract(intersections, cavities.ToList).ToList
+            If cavities.Any Then intersections = Geometry.Polyline.Subtract(intersections, cavities.ToList).ToList
 
             ' Interior slabs are ToArchElement, so GetFinalSurfaces passes them through without
             ' looking at the other side.
@@ -243,7 +243,7 @@ Namespace SurfaceDiscovery
             Return surfaces
         End Function
 
-        Private Function GetSlabRoomPolylineIntersections(room As Room, slab As Slab) As IEnumerable(Of Polyline)
+        Private Function GetSlabRoomPolylineIntersections(room As Room, slab As Slab) As IEnumerable(Of Geometry.Polyline)
             ' The room's polyline is copied because the caller changes Z on the result and must
             ' not move the room's own outline.
             If slab.OuterPolyline.Includes(room.Polyline) Then Return {room.Polyline.Copy}
@@ -309,7 +309,7 @@ Namespace SurfaceDiscovery
                 Dim intersection = b.Line.LineIntersection(roomPolylineSegment, Settings.BeamDistanceTolerance)
                 If intersection IsNot Nothing Then
                     Dim beamSurface As New Surface With {.ElementType = b.Beam.ConstructionType, .TiltType = SurfaceTiltType.Vertical}
-                    beamSurface.OuterPolyline = Polyline.GetFaceFromBaseLine(intersection.WithZ(0), b.Beam.AbsoluteBottom, b.Beam.AbsoluteBottom + b.Beam.Height)
+                    beamSurface.OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(intersection.WithZ(0), b.Beam.AbsoluteBottom, b.Beam.AbsoluteBottom + b.Beam.Height)
                     beamSurface.Element = b.Beam
                     result.Add(beamSurface)
                     result.AddRange(GetBeamExtraSurfaces(b.Beam))
@@ -334,7 +334,7 @@ Namespace SurfaceDiscovery
             If beyondWall Is Nothing Then Return Enumerable.Empty(Of Surface)()
             ' The soffit runs from the overhang edge to its projection on the wall's interior
             ' line, at the beam's bottom height.
-            Dim polyline = (New Polyline(True, {line.FromPoint, line.ToPoint, beyondWall.ToPoint, beyondWall.FromPoint})).WithZ(beam.AbsoluteBottom)
+            Dim polyline = (New Geometry.Polyline(True, {line.FromPoint, line.ToPoint, beyondWall.ToPoint, beyondWall.FromPoint})).WithZ(beam.AbsoluteBottom)
             Dim newSurface = New Surface With {.Element = beam, .ElementType = beam.ConstructionType, .TiltType = SurfaceTiltType.Horizontal,
                                     .ContactType = SurfaceContactType.ToArchElement, .CoolingType = SurfaceCoolingType.NonParticipating, .OuterPolyline = polyline}
             Return {newSurface}
@@ -388,7 +388,7 @@ Namespace SurfaceDiscovery
             If touchingBeam IsNot Nothing Then
                 topPoint = touchingBeam.AbsoluteBottom
             End If
-            result.OuterPolyline = Polyline.GetFaceFromBaseLine(surfaceBaseLine.WithZ(0), column.AbsoluteBottom, topPoint)
+            result.OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(surfaceBaseLine.WithZ(0), column.AbsoluteBottom, topPoint)
             result.Element = column
             Return result
         End Function
@@ -456,7 +456,7 @@ Namespace SurfaceDiscovery
             Return result
         End Function
 
-        Private Iterator Function GetWallInteriorPolylines(wall As Wall, surfaceBaseLine As Line) As IEnumerable(Of Polyline)
+        Private Iterator Function GetWallInteriorPolylines(wall As Wall, surfaceBaseLine As Line) As IEnumerable(Of Geometry.Polyline)
             Dim basePolyline = GetBasePolyline(wall, surfaceBaseLine)
             Yield basePolyline
 
@@ -471,7 +471,7 @@ Namespace SurfaceDiscovery
 
                 ' The face is ±1000 tall, so the vertical cut covers the whole height of the extra
                 ' part.
-                Dim face As Polyline = Polyline.GetFaceFromBaseLine(surfaceBaseLine, -1000, 1000)
+                Dim face As Geometry.Polyline = Geometry.Polyline.GetFaceFromBaseLine(surfaceBaseLine, -1000, 1000)
                 Dim verticalIntersections = matchingPolyline.VerticalIntersections(face)
                 If verticalIntersections IsNot Nothing Then
                     For Each intersection In verticalIntersections.Where(Function(i) i IsNot Nothing).ToList
@@ -493,7 +493,7 @@ Namespace SurfaceDiscovery
             Return connectedLines.Any
         End Function
 
-        Private Function GetBasePolyline(wall As Wall, surfaceBaseLine As Line) As Polyline
+        Private Function GetBasePolyline(wall As Wall, surfaceBaseLine As Line) As Geometry.Polyline
             ' The ground, main and concrete strips stack from bottom to top. For example, with
             ' height 3, ground 20 and concrete 10, the main part runs from bottom+0.6 to
             ' bottom+2.7, ground covers the first 0.6 and concrete the last 0.3.
@@ -507,7 +507,7 @@ Namespace SurfaceDiscovery
         Private Function GetWallGroundSurface(wall As Wall, polylineSegment As Line, surfaceBaseLine As Line) As Surface
             Dim groundHeight As Double = wall.Height * wall.GroundPercentage / 100
             Dim result As Surface = New Surface With {.Label = wall.Name & "-έδαφος", .ElementType = wall.ConstructionType,
-                .TiltType = SurfaceTiltType.Vertical, .OuterPolyline = Polyline.GetFaceFromBaseLine(surfaceBaseLine, wall.AbsoluteBottom, wall.AbsoluteBottom + groundHeight),
+                .TiltType = SurfaceTiltType.Vertical, .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(surfaceBaseLine, wall.AbsoluteBottom, wall.AbsoluteBottom + groundHeight),
                 .Element = wall, .ContactType = SurfaceContactType.ToGround, .BearingMinDepth = wall.BottomBearingDepth, .BearingMaxDepth = wall.TopBearingDepth}
             Return result
         End Function
@@ -515,7 +515,7 @@ Namespace SurfaceDiscovery
         Private Function GetWallConcreteSurface(wall As Wall, polylineSegment As Line, surfaceBaseLine As Line) As Surface
             Dim concreteHeight As Double = wall.Height * wall.ConcretePercentage / 100
             Dim result As Surface = New Surface With {.Label = wall.Name & "-Φ.Ο.", .ElementType = wall.ConcreteConstructionType,
-                .TiltType = SurfaceTiltType.Vertical, .OuterPolyline = Polyline.GetFaceFromBaseLine(surfaceBaseLine, wall.AbsoluteTop - concreteHeight, wall.AbsoluteTop),
+                .TiltType = SurfaceTiltType.Vertical, .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(surfaceBaseLine, wall.AbsoluteTop - concreteHeight, wall.AbsoluteTop),
                 .Element = wall, .EnergyType = SurfaceEnergyType.Opaque, .EnergyOpaqueType = SurfaceEnergyOpaqueType.Wall}
             Return result
         End Function
@@ -529,8 +529,8 @@ Namespace SurfaceDiscovery
         Private Function GetOpeningSurface(opening As Opening, baseLine As Line) As Surface
             ' The face on the side whose line meets the baseline is used. The floor elevation
             ' lifts it to absolute height.
-            Dim polyline As Polyline = If(opening.LeftLine.LineIntersection(baseLine, Settings.WallDistanceTolerance) IsNot Nothing, opening.GetLeftFace(-1), opening.GetRightFace()).WithExtraZ(opening.Wall.Floor.Elevation)
-            Dim projectedPolyline As Polyline = GetProjected(polyline, baseLine)
+            Dim polyline As Geometry.Polyline = If(opening.LeftLine.LineIntersection(baseLine, Settings.WallDistanceTolerance) IsNot Nothing, opening.GetLeftFace(-1), opening.GetRightFace()).WithExtraZ(opening.Wall.Floor.Elevation)
+            Dim projectedPolyline As Geometry.Polyline = GetProjected(polyline, baseLine)
             If projectedPolyline Is Nothing Then Return Nothing
 
             Dim result As Surface = New Surface With {.ElementType = opening.OpeningType, .Element = opening, .OuterPolyline = projectedPolyline, .TiltType = SurfaceTiltType.Vertical}
@@ -544,7 +544,7 @@ Namespace SurfaceDiscovery
             Return result
         End Function
 
-        Private Function GetProjected(polyline As Polyline, line As Line) As Polyline
+        Private Function GetProjected(polyline As Geometry.Polyline, line As Line) As Geometry.Polyline
             Dim result As New List(Of Point)
             For Each p As Point In polyline.Points
                 Dim projection As Point = p.GetProjection(line, True)
@@ -554,7 +554,7 @@ Namespace SurfaceDiscovery
                 result.Add(projection)
             Next
 
-            Dim resultPolyline = New Polyline(result, True)
+            Dim resultPolyline = New Geometry.Polyline(result, True)
             Return resultPolyline
         End Function
 
@@ -657,7 +657,7 @@ Namespace SurfaceDiscovery
                     Dim exposedLineOtherSideIntercept As Line = exposedLine.LineIntersection(otherSide, 0.0001)
                     If exposedLineOtherSideIntercept Is Nothing Then Continue For
                     Dim newSurface = New Surface() With {.Element = wall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
-                                                         .OuterPolyline = Polyline.GetFaceFromBaseLine(exposedLineOtherSideIntercept, wall.AbsoluteBottom, wall.AbsoluteTop),
+                                                         .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(exposedLineOtherSideIntercept, wall.AbsoluteBottom, wall.AbsoluteTop),
                                                          .WallExtraSurface = True}
                     newSurface.SetAngleAndOutVector(surface.AngleRad + Pi)
                     result.Add(newSurface)
@@ -674,14 +674,14 @@ Namespace SurfaceDiscovery
             For Each adjacentWall In adjacentWalls
                 ' These are the intersections of the two walls' outlines. Only segments lying on
                 ' this wall's outline and longer than 0.01 become faces.
-                Dim alations As List(Of Polyline) = adjacentWall.GrossPolyline.GetIntersections(wall.GrossPolyline, False, 0.01)
-                Dim alationsNotNull As List(Of Polyline) = (From i In alations Where i IsNot Nothing).ToList
+                Dim alations As List(Of Geometry.Polyline) = adjacentWall.GrossPolyline.GetIntersections(wall.GrossPolyline, False, 0.01)
+                Dim alationsNotNull As List(Of Geometry.Polyline) = (From i In alations Where i IsNot Nothing).ToList
                 Dim lineSegmentsBetweenWalls = alationsNotNull.SelectMany(Function(p) p.LineSegments).Where(Function(s) s.LiesOn(wall.GrossPolyline, 0.001)).Where(Function(s) s.Length > 0.01).ToList
                 For Each l In lineSegmentsBetweenWalls
 
                     ' The element is the adjacent wall but the construction type is this wall's.
                     Dim newSurface = New Surface() With {.Element = adjacentWall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
-                                                         .OuterPolyline = Polyline.GetFaceFromBaseLine(l, adjacentWall.AbsoluteBottom, adjacentWall.AbsoluteTop),
+                                                         .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(l, adjacentWall.AbsoluteBottom, adjacentWall.AbsoluteTop),
                                                          .WallExtraSurface = True}
                     ' Extra surfaces face opposite to this surface. Through WallExtraSurface they
                     ' make the pieces facing them ToArchElement.
@@ -705,7 +705,7 @@ Namespace SurfaceDiscovery
             Dim newLine = New Line(newfromPoint, newToPoint, "")
 
             Dim newSurface = New Surface() With {.Element = wall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
-                                                 .OuterPolyline = Polyline.GetFaceFromBaseLine(newLine, wall.AbsoluteBottom, wall.AbsoluteTop),
+                                                 .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(newLine, wall.AbsoluteBottom, wall.AbsoluteTop),
                                                  .WallExtraSurface = True}
             newSurface.SetAngleAndOutVector(surface.AngleRad + Pi)
             Return {newSurface}
@@ -781,10 +781,10 @@ Namespace SurfaceDiscovery
         End Function
 
         Private Function GetFacingSurfaces(thisSurface As Surface, otherSideSurface As Surface) As IEnumerable(Of Surface)
-            Dim projection As Polyline = GetProjection(otherSideSurface, thisSurface)
+            Dim projection As Geometry.Polyline = GetProjection(otherSideSurface, thisSurface)
             If projection Is Nothing Then Return New List(Of Surface)
 
-            Dim intersections As List(Of Polyline) = thisSurface.OuterPolyline.GetIntersections(projection, False, 0.01).ToList
+            Dim intersections As List(Of Geometry.Polyline) = thisSurface.OuterPolyline.GetIntersections(projection, False, 0.01).ToList
             If intersections Is Nothing Then Return New List(Of Surface)
 
             Dim result = intersections.Select(Function(intersection)
@@ -804,14 +804,14 @@ Namespace SurfaceDiscovery
             If otherSideSurface.WallExtraSurface Then Return SurfaceContactType.ToArchElement Else Return SurfaceContactType.ToAdjacentSpace
         End Function
 
-        Private Function GetProjection(otherSideSurface As Surface, thisSurface As Surface) As Polyline
-            Dim projection As Polyline = otherSideSurface.GetProjectionOn(thisSurface)
+        Private Function GetProjection(otherSideSurface As Surface, thisSurface As Surface) As Geometry.Polyline
+            Dim projection As Geometry.Polyline = otherSideSurface.GetProjectionOn(thisSurface)
             If projection Is Nothing OrElse projection.Vertexes.Count < 4 Then Return Nothing
             Return projection
         End Function
 
         Private Function GetRemainingSurfaces(surface As Surface, surfacesToRemove As IEnumerable(Of Surface)) As IEnumerable(Of Surface)
-            Dim usedPolylines As List(Of Polyline) = (From s In surfacesToRemove Select s.OuterPolyline).ToList
+            Dim usedPolylines As List(Of Geometry.Polyline) = (From s In surfacesToRemove Select s.OuterPolyline).ToList
 
             Dim remainingPolylines = surface.OuterPolyline.SubtractN(usedPolylines)
             Dim result As List(Of Surface) = (From r In remainingPolylines Select New Surface() With {
@@ -1020,7 +1020,7 @@ Namespace SurfaceDiscovery
         End Function
 
         Private Iterator Function FromRoofFace(face As RoofFace, room As Room, horizontal As Boolean, bottomZ As Double?) As IEnumerable(Of Surface)
-            Dim poly = New Polyline(True, face.Points.ToArray).WithZ(0)
+            Dim poly = New Geometry.Polyline(True, face.Points.ToArray).WithZ(0)
             Dim roomPoly = room.Polyline.Copy.WithZ(0)
             Dim intersections = roomPoly.GetIntersections(poly, False, 0.01)
 
@@ -1030,7 +1030,7 @@ Namespace SurfaceDiscovery
                 If intersection Is Nothing Then Exit Function
                 intersection.RemoveSameVertexes(0.001)
                 intersection.RemoveSameLinePoints(0.001, False)
-                Dim baseline As Polyline = intersection.ProjectOn(face.GetPlane(False))
+                Dim baseline As Geometry.Polyline = intersection.ProjectOn(face.GetPlane(False))
 
                 Dim newSurface As New Surface(AddedBy.SurfaceDiscoverer) With {.OuterPolyline = If(horizontal,
                                                                             intersection.WithZ(bottomZ.Value),

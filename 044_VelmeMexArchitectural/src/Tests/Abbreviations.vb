@@ -558,9 +558,9 @@ Public Class RoofPolylines
     ''' A T-shaped outline of four 5 by 5 squares (three in a row and one on the middle), starting
     ''' at (0, 0).
     ''' </summary>
-    Public Shared ReadOnly Property TetrisBrickShape As Polyline
+    Public Shared ReadOnly Property TetrisBrickShape As Geometry.Polyline
         Get
-            Return New Polyline(True, New Point(0, 0), New Point(15, 0), New Point(15, 5), New Point(10, 5),
+            Return New Geometry.Polyline(True, New Point(0, 0), New Point(15, 0), New Point(15, 5), New Point(10, 5),
                                 New Point(10, 10), New Point(5, 10), New Point(5, 5), New Point(0, 5))
         End Get
     End Property
@@ -568,18 +568,18 @@ Public Class RoofPolylines
     ''' <summary>
     ''' Points on one line: no area, so no roof can be built on it.
     ''' </summary>
-    Public Shared ReadOnly Property Invalid As Polyline
+    Public Shared ReadOnly Property Invalid As Geometry.Polyline
         Get
-            Return New Polyline(True, New Point(0, 0), New Point(5, 0), New Point(10, 0))
+            Return New Geometry.Polyline(True, New Point(0, 0), New Point(5, 0), New Point(10, 0))
         End Get
     End Property
 
     ''' <summary>
     ''' A bow tie whose second and fourth sides cross.
     ''' </summary>
-    Public Shared ReadOnly Property SelfIntersecting As Polyline
+    Public Shared ReadOnly Property SelfIntersecting As Geometry.Polyline
         Get
-            Return New Polyline(True, New Point(0, 0), New Point(10, 10), New Point(10, 0), New Point(0, 10))
+            Return New Geometry.Polyline(True, New Point(0, 0), New Point(10, 10), New Point(10, 0), New Point(0, 10))
         End Get
     End Property
 End Class

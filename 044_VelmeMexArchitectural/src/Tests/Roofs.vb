@@ -316,7 +316,7 @@ Namespace Tests
         Dim s4 As String = "Roof calculation algorithm"
         Dim s5 As String = "Αλγόριθμος υπολογισμού στέγης"
         Dim s6 As String = VelmeMex.Applications.SimpleLocalization.L(s4, s5)
-        Dim pols() As Polyline = {RoofPolylines.Invalid, RoofPolylines.SelfIntersecting}
+        Dim pols() As Geometry.Polyline = {RoofPolylines.Invalid, RoofPolylines.SelfIntersecting}
         For Each pol In pols
             ' The message box mock has to be armed before the clicks that raise it, once for each
             ' polyline.
@@ -332,7 +332,7 @@ Namespace Tests
     Public Sub MovingGrip()
         If Not RoofsAvailable Then Exit Sub
 
-        Dim pol = Polyline.GetNGon(Point.Zero, 5, 5)
+        Dim pol = Geometry.Polyline.GetNGon(Point.Zero, 5, 5)
         ClickRoofTool(RoofType.Skeleton, RoofState.Open)
         Click(pol.Points.ToArray)
         Click(pol.Points.First, Keys.None)

@@ -13,10 +13,10 @@ Namespace Tests
   <TestMethod()> Public Sub OverhangShadesBandOfProfileAngleHeight()
     Dim shading As New LocalShading With {.OverHangFlag = True, .OverHangProjection = 0.2, .OverHangVerticalOffset = 0, .OverHanghHorizontalOverlap = 0,
                                           .LeftSideFinFlag = False, .RightSideFinFlag = False, .LouvresFlag = False}
-    Dim overhang As Polyline = Nothing, overhangSolar As Polyline = Nothing, overhangNpc As Double
-    Dim finL As Polyline = Nothing, finLS As Polyline = Nothing, finLNpc As Double
-    Dim finR As Polyline = Nothing, finRS As Polyline = Nothing, finRNpc As Double
-    Dim louvres As List(Of Polyline) = Nothing, louvresS As List(Of Polyline) = Nothing, total As Double
+    Dim overhang As Geometry.Polyline = Nothing, overhangSolar As Geometry.Polyline = Nothing, overhangNpc As Double
+    Dim finL As Geometry.Polyline = Nothing, finLS As Geometry.Polyline = Nothing, finLNpc As Double
+    Dim finR As Geometry.Polyline = Nothing, finRS As Geometry.Polyline = Nothing, finRNpc As Double
+    Dim louvres As List(Of Geometry.Polyline) = Nothing, louvresS As List(Of Geometry.Polyline) = Nothing, total As Double
 
     ' A south window (orientation 180) 1.2 x 1.5 m at 38° N, 21 June, solar noon.
     Dim result = ShadingCalculations.GetHourShadeCoefficientFromLocalShading(shading, 38, 172, 12, 180, 1.2, 1.5, 90,
@@ -35,10 +35,10 @@ Namespace Tests
 
   <TestMethod()> Public Sub NorthWindowAtNoonGetsNoSun()
     Dim shading As New LocalShading With {.OverHangFlag = True, .OverHangProjection = 1}
-    Dim o As Polyline = Nothing, os As Polyline = Nothing, onpc As Double
-    Dim l As Polyline = Nothing, ls As Polyline = Nothing, lnpc As Double
-    Dim r As Polyline = Nothing, rs As Polyline = Nothing, rnpc As Double
-    Dim lv As List(Of Polyline) = Nothing, lvs As List(Of Polyline) = Nothing, total As Double
+    Dim o As Geometry.Polyline = Nothing, os As Geometry.Polyline = Nothing, onpc As Double
+    Dim l As Geometry.Polyline = Nothing, ls As Geometry.Polyline = Nothing, lnpc As Double
+    Dim r As Geometry.Polyline = Nothing, rs As Geometry.Polyline = Nothing, rnpc As Double
+    Dim lv As List(Of Geometry.Polyline) = Nothing, lvs As List(Of Geometry.Polyline) = Nothing, total As Double
 
     Dim result = ShadingCalculations.GetHourShadeCoefficientFromLocalShading(shading, 38, 172, 12, 0, 1.2, 1.5, 90,
                      o, os, onpc, l, ls, lnpc, r, rs, rnpc, lv, lvs, total)

@@ -91,7 +91,7 @@ Namespace Tests
     bld.Elements.Add(window)
 
     ' The room on the interior faces.
-    Dim outline As New Polyline
+    Dim outline As New Geometry.Polyline
     outline.IsClosed = True
     For Each p In {New Point(0.25, 0.25), New Point(4.75, 0.25), New Point(4.75, 3.75), New Point(0.25, 3.75)}
       outline.Vertexes.Add(New Vertex(p.X, p.Y, 0, 0, bld.LengthUnit))

@@ -233,7 +233,7 @@ Namespace Tools
                     P(2) = P(1).Polar(0, BoxWidth)
                     P(3) = P(0).Polar(0, BoxWidth)
 
-                    Dim BoxPline As New Polyline(P)
+                    Dim BoxPline As New Geometry.Polyline(P)
                     BoxPline.IsClosed = True
 
                     If DownPoint = Ann.ArrowEndPoint Then
@@ -291,7 +291,7 @@ Namespace Tools
                     P1(2) = P1(1).Polar(0, BoxWidth)
                     P1(3) = P1(0).Polar(0, BoxWidth)
 
-                    Dim BoxPline1 As New Polyline(P1)
+                    Dim BoxPline1 As New Geometry.Polyline(P1)
                     BoxPline1.IsClosed = True
 
                     ' A resize is shown only while the arrow end stays outside the resized box;
@@ -320,7 +320,7 @@ Namespace Tools
                     P(2) = P(1).Polar(0, BoxWidth)
                     P(3) = P(0).Polar(0, BoxWidth)
 
-                    Dim BoxPline As New Polyline(P)
+                    Dim BoxPline As New Geometry.Polyline(P)
                     BoxPline.IsClosed = True
 
                     Dim A As New aPoint(Ann.ArrowEndPoint)
@@ -357,7 +357,7 @@ Namespace Tools
             P(2) = P(1).Polar(0, Width)
             P(3) = P(0).Polar(0, Width)
 
-            Dim BoxPline As New Polyline(P)
+            Dim BoxPline As New Geometry.Polyline(P)
             BoxPline.IsClosed = True
 
             If style = Annotation.Styles.RectangleSimple Then
@@ -389,7 +389,7 @@ Namespace Tools
                     Dim ang = minPV.GetAngle(minP)
                     Dim P2 = minPV.Polar(ang, ll(minI).Length / 8)
                     Dim P3 = P2.Polar(ang, ll(minI).Length / 4)
-                    BoxPline = New Polyline()
+                    BoxPline = New Geometry.Polyline()
 
                     For i = 0 To ll.Count - 1
                         BoxPline.Vertexes.Add(New Vertex(ll(i).FromPoint))
@@ -434,7 +434,7 @@ Namespace Tools
                     P(2) = P(1).Polar(0, BoxWidth)
                     P(3) = P(0).Polar(0, BoxWidth)
 
-                    Dim BoxPline As New Polyline(P)
+                    Dim BoxPline As New Geometry.Polyline(P)
                     BoxPline.IsClosed = True
 
                     If FromPoint = Ann.ArrowEndPoint Then
@@ -477,7 +477,7 @@ Namespace Tools
                     P1(2) = P1(1).Polar(0, BoxWidth)
                     P1(3) = P1(0).Polar(0, BoxWidth)
 
-                    Dim BoxPline1 As New Polyline(P1)
+                    Dim BoxPline1 As New Geometry.Polyline(P1)
                     BoxPline1.IsClosed = True
                     Dim AP = New aPoint(Ann.ArrowEndPoint)
                     If TestArrowEndPoint(AP, BoxPline1, Ann.Style) Then
@@ -515,7 +515,7 @@ Namespace Tools
                     P(2) = P(1).Polar(0, BoxWidth)
                     P(3) = P(0).Polar(0, BoxWidth)
 
-                    Dim BoxPline As New Polyline(P)
+                    Dim BoxPline As New Geometry.Polyline(P)
                     BoxPline.IsClosed = True
 
                     Dim A As New aPoint(Ann.ArrowEndPoint)
@@ -543,7 +543,7 @@ Namespace Tools
         ''' afterwards. The simple style takes minIntersect as the segment loop leaves it. The other
         ''' styles take the value that minIntersect held when the nearest projection was found.
         ''' </summary>
-        Private Shared Function TestArrowEndPoint(ArrowEndPoint As aPoint, BoxPline As Polyline, style As Annotation.Styles) As Boolean
+        Private Shared Function TestArrowEndPoint(ArrowEndPoint As aPoint, BoxPline As Geometry.Polyline, style As Annotation.Styles) As Boolean
             If BoxPline.Includes(ArrowEndPoint) OrElse BoxPline.IsPointOnPolyline(ArrowEndPoint, 0.0001) Then Return False
 
             Dim minValidP As aPoint = Nothing
@@ -579,7 +579,7 @@ Namespace Tools
         ''' Moves the given point onto the nearest edge projection in place by overwriting its X and
         ''' Y. Returns False only when no edge yields a projection.
         ''' </summary>
-        Private Shared Function TestArrowStartPoint(ArrowStartPoint As aPoint, BoxPline As Polyline) As Boolean
+        Private Shared Function TestArrowStartPoint(ArrowStartPoint As aPoint, BoxPline As Geometry.Polyline) As Boolean
             Dim minValidP As aPoint = Nothing
             Dim minDist As Double = 9999
 
@@ -660,7 +660,7 @@ Namespace Tools
                 Case ActionType.DrawRectangle
                     If _Point1 IsNot Nothing Then
                         Dim B = New Box(New Point(_Point1), New Point(pt))
-                        Dim P As New Polyline({B.BottomLeft, B.TopLeft, B.TopRight, B.BottomRight})
+                        Dim P As New Geometry.Polyline({B.BottomLeft, B.TopLeft, B.TopRight, B.BottomRight})
                         P.IsClosed = True
                         figures.Add(P.ToVdPolyline(document, Color.Red))
                     End If
@@ -821,7 +821,7 @@ Namespace Tools
             P(2) = P(1).Polar(0, Width)
             P(3) = P(0).Polar(0, Width)
 
-            Dim BoxPline As New Polyline(P)
+            Dim BoxPline As New Geometry.Polyline(P)
             BoxPline.IsClosed = True
 
             If style = Annotation.Styles.RectangleSimple Then
@@ -848,7 +848,7 @@ Namespace Tools
                     Dim ang = minPV.GetAngle(minP)
                     Dim P2 = minPV.Polar(ang, ll(minI).Length / 8)
                     Dim P3 = P2.Polar(ang, ll(minI).Length / 4)
-                    BoxPline = New Polyline()
+                    BoxPline = New Geometry.Polyline()
 
                     For i = 0 To ll.Count - 1
                         BoxPline.Vertexes.Add(New Vertex(ll(i).FromPoint))

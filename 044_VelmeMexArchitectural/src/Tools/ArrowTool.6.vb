@@ -58,8 +58,8 @@ Partial Public Class ArrowTool
                 r.AddRange(TextTool.GetTextPreview(_vd, document, _MouseDownPoint, pt, DirectCast(e, Elements.Text), _currentAction = ActionType.MovingGripPoint))
             Case TypeOf e Is Annotation
                 r.AddRange(AnnotationTool.GetPreview(_vd, document, _MouseDownPoint, pt, DirectCast(e, Annotation), _currentAction = ActionType.MovingGripPoint))
-            Case TypeOf e Is Elements.PolylineElement
-                r.AddRange(PolylineTool.GetPreview(_vd, _MouseDownPoint, pt, DirectCast(e, Elements.PolylineElement), _currentAction = ActionType.MovingGripPoint))
+            Case TypeOf e Is Elements.Polyline
+                r.AddRange(PolylineTool.GetPreview(_vd, _MouseDownPoint, pt, DirectCast(e, Elements.Polyline), _currentAction = ActionType.MovingGripPoint))
             Case TypeOf e Is Elements.Circle
                 r.AddRange(CircleTool.GetPreview(_vd, _MouseDownPoint, pt, DirectCast(e, Elements.Circle), _currentAction = ActionType.MovingGripPoint))
             Case TypeOf e Is Elements.Rectangle

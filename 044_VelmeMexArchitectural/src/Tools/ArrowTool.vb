@@ -202,11 +202,11 @@ Namespace Tools
                         Dim textTool = CType(tool, AnnotationTool)
                         _currentToolset = textTool.SelectedToolset(DirectCast(selection, Elements.Annotation))
                         _currentToolset.Name = "AnnotationTools"
-                    ElseIf TypeOf selection Is Elements.PolylineElement Then
+                    ElseIf TypeOf selection Is Elements.Polyline Then
                         Dim tool As ITool = Nothing
                         RaiseEvent GetTool("PolylineTool", tool)
                         Dim polylineTool = CType(tool, PolylineTool)
-                        _currentToolset = polylineTool.SelectedToolset(DirectCast(selection, Elements.PolylineElement))
+                        _currentToolset = polylineTool.SelectedToolset(DirectCast(selection, Elements.Polyline))
                         _currentToolset.Name = "Polylinetools"
                     ElseIf TypeOf selection Is Elements.Rectangle Then
                         Dim tool As ITool = Nothing

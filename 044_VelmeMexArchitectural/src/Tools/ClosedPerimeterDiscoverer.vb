@@ -3,9 +3,9 @@ Imports VelmeMex.Architectural.Elements
 
 Namespace Tools
     Public Class ClosedPerimeterDiscoverer
-        Public Shared Function GetClosedPerimeters(floor As Floor) As Polyline()
+        Public Shared Function GetClosedPerimeters(floor As Floor) As Geometry.Polyline()
             Dim exteriorLines = GetExteriorLines(floor)
-            Dim perimeters As New List(Of Polyline)
+            Dim perimeters As New List(Of Geometry.Polyline)
             For Each l In exteriorLines
                 ' Skip lines already on a found perimeter (0.1 tolerance) so one outline is not
                 ' found again from each of its sides.
@@ -27,7 +27,7 @@ Namespace Tools
             Return wallLines.Concat(columnLines).ToArray
         End Function
 
-        Private Shared Function GetFirstPossibleZonePerimeter(startingLine As Line, restLines As List(Of Line)) As Polyline
+        Private Shared Function GetFirstPossibleZonePerimeter(startingLine As Line, restLines As List(Of Line)) As Geometry.Polyline
             Dim perimeterPoints = startingLine.Points.ToList
 
             Dim line = startingLine
@@ -41,7 +41,7 @@ Namespace Tools
                 Dim p = line.GetOtherPoint(perimeterPoints.Last, 0.1)
                 ' The outline is closed when the walk gets back to the start line's FromPoint.
                 If p.Equals2D(startingLine.FromPoint, 0.1) Then
-                    Dim perimeter As New Polyline(True, perimeterPoints.ToArray)
+                    Dim perimeter As New Geometry.Polyline(True, perimeterPoints.ToArray)
                     perimeter.RemoveSamePoints()
                     perimeter.RemoveSameLinePoints(0.1, False)
 
@@ -68,7 +68,7 @@ Namespace Tools
 
 #Region "Old"
 
-        <Obsolete> Public Shared Function GetClosedPerimeters_Old(floor As Floor) As Polyline()
+        <Obsolete> Public Shared Function GetClosedPerimeters_Old(floor As Floor) As Geometry.Polyline()
             Dim possibleWalls As List(Of Wall) = (From w In floor.Building.Elements.OfType(Of Wall) Where w.Floor = floor).ToList
             Dim possibleZone As Wall() = GetFirstPossibleZonePerimeter(possibleWalls.ToArray)
             Dim ps As New List(Of Wall())
@@ -84,9 +84,9 @@ Namespace Tools
             Return (From w In ps Select GetFrom(w)).ToArray
         End Function
 
-        Private Shared Function GetFrom(walls As Wall()) As Polyline
+        Private Shared Function GetFrom(walls As Wall()) As Geometry.Polyline
             Dim p = (From w In walls Select w.ExteriorLine.FromPoint).ToArray
-            Return New Polyline(True, p)
+            Return New Geometry.Polyline(True, p)
         End Function
 
         Private Shared Function GetFirstPossibleZonePerimeter(walls As Wall()) As Wall()

@@ -69,7 +69,7 @@ Public Class Mirror
         d.Add(GetType(Annotation), Function(e) GetMirrorAnnotationChanges(e))
         d.Add(GetType(Elements.Rectangle), Function(e) GetMirrorRectangleChanges(e))
         d.Add(GetType(Elements.Circle), Function(e) GetMirrorCircleChanges(e))
-        d.Add(GetType(Elements.PolylineElement), Function(e) GetMirrorPolylineChanges(e))
+        d.Add(GetType(Elements.Polyline), Function(e) GetMirrorPolylineChanges(e))
         d.Add(GetType(ThermalBridge), Function(e) GetMirrorThermalBridgeChanges(e))
 
         Dim changes As List(Of UndoableChange)
@@ -206,7 +206,7 @@ Public Class Mirror
         Return GeometryUtil.GetMirrorPointChanges(circle.Center, axis)
     End Function
 
-    Private Function GetMirrorPolylineChanges(ByVal polyline As Elements.PolylineElement) As IEnumerable(Of UndoableChange)
+    Private Function GetMirrorPolylineChanges(ByVal polyline As Elements.Polyline) As IEnumerable(Of UndoableChange)
         Return GeometryUtil.GetMirrorPolylineChanges(polyline.Polyline, axis)
     End Function
 

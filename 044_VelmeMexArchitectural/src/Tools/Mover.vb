@@ -56,7 +56,7 @@ Public Class Mover
                 Case TypeOf e Is Annotation
                     Dim airlineSize As Double = e.Floor.Building.DefaultValues.PointProximityThresholdPixels * _Document.ActiveLayOut.PixelSize
                     changes.AddRange(AnnotationTool.GetMoveChanges(FromPoint, ToPoint, e))
-                Case TypeOf e Is Elements.PolylineElement
+                Case TypeOf e Is Elements.Polyline
                     changes.AddRange(PolylineTool.GetMoveChanges(FromPoint, ToPoint, e))
                 Case TypeOf e Is Elements.Circle
                     changes.AddRange(CircleTool.GetMoveChanges(FromPoint, ToPoint, e))

@@ -626,7 +626,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
         Dim ret As New List(Of Vdraw.vdPrimaries.vdFigure)
         ' No current point gives an empty preview.
         If pt Is Nothing Then Return ret
-        Dim geomPolyline As New Polyline
+        Dim geomPolyline As New Geometry.Polyline
         For Each p As aPoint In _Points
             geomPolyline.Vertexes.Add(New Vertex(p))
         Next
@@ -665,7 +665,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
         ' An unset Color parameter falls back to red.
         If color = Nothing Then color = System.Drawing.Color.Red
         ' The preview is built with the closed flag set.
-        Dim pline As Vdraw.vdFigures.vdPolyline = geomPolyline.ToVdPolyline(document, color, LineWeight, Polyline.ClosedFlagArgument.Closed)
+        Dim pline As Vdraw.vdFigures.vdPolyline = geomPolyline.ToVdPolyline(document, color, LineWeight, Geometry.Polyline.ClosedFlagArgument.Closed)
         If fillet > 0 Then pline.FilletRadius(fillet)
         ret.Add(pline)
         Return ret

@@ -39,7 +39,7 @@ Namespace Tools
         ''' refilled only by Activate and Reset, so polylines added on another floor or added later
         ''' are not hit until then.
         ''' </summary>
-        Private _Plines As New List(Of PolylineElement)
+        Private _Plines As New List(Of Polyline)
 
         Private _mode As Modes = Modes.CreatePline
 
@@ -96,7 +96,7 @@ Namespace Tools
             ' for them.
             If _mode <> Modes.CreatePline Then
                 _Plines.Clear()
-                For Each Pline As PolylineElement In Building.GetElements(GetType(PolylineElement), Building.ActiveFloor)
+                For Each Pline As Polyline In Building.GetElements(GetType(Polyline), Building.ActiveFloor)
                     _Plines.Add(Pline)
                 Next
             End If
@@ -109,7 +109,7 @@ Namespace Tools
             MyBase.Reset()
             If _mode <> Modes.CreatePline Then
                 _Plines.Clear()
-                For Each Pline As PolylineElement In Building.GetElements(GetType(PolylineElement), Building.ActiveFloor)
+                For Each Pline As Polyline In Building.GetElements(GetType(Polyline), Building.ActiveFloor)
                     _Plines.Add(Pline)
                 Next
             End If
@@ -202,7 +202,7 @@ Namespace Tools
         ''' Returns the undo records for the chosen value and also writes that value into the grid.
         ''' A cancelled dialog, or a selection that cannot be resolved, returns an empty list.
         ''' </summary>
-        Public Function PropertyGridButtonClicked(pg As WindowsForms.XPropertyGrid, propertyPath As String, pl As PolylineElement) As List(Of UndoableChange)
+        Public Function PropertyGridButtonClicked(pg As WindowsForms.XPropertyGrid, propertyPath As String, pl As Polyline) As List(Of UndoableChange)
             Dim lret As New List(Of UndoableChange)
             Select Case propertyPath.ToLowerInvariant
                 Case "linewidth"
@@ -251,12 +251,12 @@ Namespace Tools
         End Function
 
         Public Shared Sub PropertyGridListIndexChanged(sender As VelmeMex.WindowsForms.XPropertyGrid, listprodata As PropData, ActiveObject As Object, ActiveIndex As Integer)
-            Dim pl As PolylineElement
+            Dim pl As Polyline
             ' With a multiple selection the source is a list, and its first polyline is used.
             If TypeOf sender.Source Is IList(Of Object) AndAlso DirectCast(sender.Source, IList(Of Object)).Count > 0 Then
-                pl = DirectCast(CType(sender.Source, IList(Of Object))(0), PolylineElement)
+                pl = DirectCast(CType(sender.Source, IList(Of Object))(0), Polyline)
             Else
-                pl = DirectCast(sender.Source, PolylineElement)
+                pl = DirectCast(sender.Source, Polyline)
             End If
             ' The first and last vertices keep fixed coordinates. With 5 vertices, only indices 1
             ' to 3 become editable.
@@ -271,7 +271,7 @@ Namespace Tools
         ''' Builds a temporary red polyline outside the document's entity list. It must branch
         ''' exactly like GetMoveChanges, so that the preview matches the committed move.
         ''' </summary>
-        Public Shared Function GetPreview(vd As Global.vdControls.vdFramedControl, DownPoint As Elements.aPoint, CurrentPoint As Elements.aPoint, Pline As PolylineElement, MovingGrip As Boolean) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
+        Public Shared Function GetPreview(vd As Global.vdControls.vdFramedControl, DownPoint As Elements.aPoint, CurrentPoint As Elements.aPoint, Pline As Polyline, MovingGrip As Boolean) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Dim lret As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Dim q As New VectorDraw.Professional.vdFigures.vdPolyline
             q.SetUnRegisterDocument(vd.BaseControl.ActiveDocument)
@@ -321,7 +321,7 @@ Namespace Tools
         ''' Produces an X and a Y change for each moved vertex. ElementModified is set only on the Y
         ''' change, so the pair must stay together and in this order.
         ''' </summary>
-        Public Shared Function GetMoveChanges(FromPoint As aPoint, CurrentPoint As aPoint, pline As PolylineElement) As List(Of UndoableChange)
+        Public Shared Function GetMoveChanges(FromPoint As aPoint, CurrentPoint As aPoint, pline As Polyline) As List(Of UndoableChange)
             Dim lret As New List(Of UndoableChange)
 
             If FromPoint.Type = aPoint.PointType.PolylinePoint Then
@@ -471,10 +471,10 @@ Namespace Tools
                     lclosed = True
                 End If
             End If
-            Dim pl As New PolylineElement(New Geometry.Polyline, Building.ActiveFloor)
+            Dim pl As New Polyline(New Geometry.Polyline, Building.ActiveFloor)
             ' The number is the count of all polylines in the building plus one. With 3 existing,
             ' the name ends in "Polyline 4". After deletions this name can repeat.
-            pl.Name = _Strings.LocalizedString("Polyline") & " " & (Building.CountElements(GetType(PolylineElement)) + 1).ToString
+            pl.Name = _Strings.LocalizedString("Polyline") & " " & (Building.CountElements(GetType(Polyline)) + 1).ToString
             pl.fez.IsClosed = lclosed
             For Each p As aPoint In Points
                 pl.fez.Vertexes.Add(New Geometry.Vertex(p, 0))
@@ -489,8 +489,8 @@ Namespace Tools
         End Sub
 
         Private Sub AddVertex(pt As Elements.aPoint)
-            If TypeOf pt.TopMostElement Is PolylineElement Then
-                Dim pl As PolylineElement = CType(pt.TopMostElement, PolylineElement)
+            If TypeOf pt.TopMostElement Is Polyline Then
+                Dim pl As Polyline = CType(pt.TopMostElement, Polyline)
 
                 Dim lChanges As New List(Of UndoableChange)
                 ' Segment i (zero-based) gives insert position i + 1, between its two end points.
@@ -522,8 +522,8 @@ Namespace Tools
         End Sub
 
         Private Sub DeleteVertex(pt As Elements.aPoint)
-            If TypeOf pt.TopMostElement Is PolylineElement Then
-                Dim pl As PolylineElement = CType(pt.TopMostElement, PolylineElement)
+            If TypeOf pt.TopMostElement Is Polyline Then
+                Dim pl As Polyline = CType(pt.TopMostElement, Polyline)
                 ' A polyline keeps at least two vertices. Clicks on a two-vertex polyline are
                 ' ignored.
                 If pl.fez.Vertexes.Count = 2 Then Exit Sub
@@ -572,7 +572,7 @@ Namespace Tools
         ''' do nothing.
         ''' </summary>
         Protected Sub TestPointForSnapToPline(ByRef ret As Elements.aPoint, off As Double)
-            For Each Pline As PolylineElement In _Plines
+            For Each Pline As Polyline In _Plines
                 If Pline.IsPointInside(ret, off) Then
                     If _mode = Modes.DeleteVertex Then
                         For Each v As Geometry.Vertex In Pline.fez.Vertexes

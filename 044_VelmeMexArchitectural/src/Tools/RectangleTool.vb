@@ -283,7 +283,7 @@ Public Class RectangleTool : Implements ITool
         Dim bx As New Global.VelmeMex.Geometry.Box(Rectangle.BoundingBox)
         ' The move preview applies the grip type of the point where the drag started.
         bx.Modify(DownPoint.Type, CurrentPoint)
-        ret.Add(bx.ToPolyline.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Blue, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed))
+        ret.Add(bx.ToPolyline.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Blue, VdConstLineWeight.vdLW_0, Geometry.Polyline.ClosedFlagArgument.Closed))
 
         Return ret
 
@@ -371,7 +371,7 @@ Public Class RectangleTool : Implements ITool
         Dim bx As New Global.VelmeMex.Geometry.Box
         bx.ExpandToInclude({_Points(0), CurrentPoint})
 
-        Dim pl As vdPolyline = bx.ToPolyline.ToVdPolyline(document, Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Open)
+        Dim pl As vdPolyline = bx.ToPolyline.ToVdPolyline(document, Color.Red, VdConstLineWeight.vdLW_0, Geometry.Polyline.ClosedFlagArgument.Open)
 
         ' Unit tests have no renderer, so the returned list is replaced by the preview polyline
         ' alone for inspection. Otherwise the preview is drawn directly.

@@ -210,7 +210,7 @@ Public Class RoofTool
     ''' </summary>
     Public Shared Function GetMoveSkylightPreview(vd As vdFramedControl, mouseDownPoint As aPoint, toPoint As aPoint, skylight As Skylight) As List(Of vdFigure)
         Dim displaced = skylight.ExteriorPolyline.GetDisplaced(mouseDownPoint, toPoint)
-        Dim roof As Polyline = skylight.Face.ToPolyline
+        Dim roof As Geometry.Polyline = skylight.Face.ToPolyline
         ' The move counts as valid only when every vertex of the displaced skylight lies inside
         ' the roof face. An invalid move is drawn red with a heavier line weight.
         Dim valid = displaced.Vertexes.All(Function(v) roof.Includes(v))

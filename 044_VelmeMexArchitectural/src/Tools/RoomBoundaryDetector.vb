@@ -38,7 +38,7 @@ Namespace Tools
       Private Function ToPossibleRoom(polygon As Polygon) As Tuple(Of Polygon, Polygon)
          ' The inset can yield no polyline for a narrow outline, which drops that candidate; when
          ' it yields several, only the first is kept.
-         Dim insetPolygons As List(Of Polyline) = polygon.GetOffsetInside(0.3)
+         Dim insetPolygons As List(Of Geometry.Polyline) = polygon.GetOffsetInside(0.3)
          If Not insetPolygons.Any() Then Return Nothing
 
          Dim insetPolygon As New Polygon(insetPolygons.First())

@@ -355,7 +355,7 @@ Namespace Tools
             End Select
         End Sub
 
-        Private Sub CheckRoomPolyline(p As Polyline)
+        Private Sub CheckRoomPolyline(p As Geometry.Polyline)
             For Each l As Line In p.LineSegments
                 ' Warns at most once per polyline for any segment shorter than 0.05. It only shows
                 ' a message and returns nothing.
@@ -376,7 +376,7 @@ Namespace Tools
         ''' when no crossings, overlaps or room intersections were found. The message is built even
         ''' when the result is valid.
         ''' </summary>
-        Private Function PolylineIsValid(polyline As Polyline, ByRef message As String, ByRef invalidPoints As List(Of Point), ByRef lineOverlaps As List(Of Line), ByRef roomOverlaps As List(Of Polyline)) As Boolean
+        Private Function PolylineIsValid(polyline As Geometry.Polyline, ByRef message As String, ByRef invalidPoints As List(Of Point), ByRef lineOverlaps As List(Of Line), ByRef roomOverlaps As List(Of Geometry.Polyline)) As Boolean
 
             Dim intersectedPoints As New List(Of Point)
             'Check for intersections or overlaps
@@ -465,13 +465,13 @@ Namespace Tools
                 p.Z = 0.0
                 l.Add(p)
             Next
-            Dim polyline As New Polyline(l, False)
+            Dim polyline As New Geometry.Polyline(l, False)
             polyline.IsClosed = True
             Dim message = ""
 
             Dim invalidPoints As New List(Of Point)
             Dim lineOverlaps As New List(Of Line)
-            Dim roomOverlaps As New List(Of Polyline)
+            Dim roomOverlaps As New List(Of Geometry.Polyline)
             ' The outline is cleared before the dialog opens, so the next click starts a new room.
             If Not (PolylineIsValid(polyline, message, invalidPoints, lineOverlaps, roomOverlaps)) Then
                 Reset()
@@ -481,7 +481,7 @@ Namespace Tools
                 Return Nothing
             End If
 
-            Dim roomPolyline As New Polyline
+            Dim roomPolyline As New Geometry.Polyline
             roomPolyline.IsClosed = True
 
             ' The elevation comes from a slab under the outline, or is 0 when none is found.
@@ -525,7 +525,7 @@ Namespace Tools
 
         End Function
 
-        Private Function GetRoomElevation(polyline As Polyline) As Double
+        Private Function GetRoomElevation(polyline As Geometry.Polyline) As Double
             ' Considers only slabs on the active floor with an elevation below 1.5 whose outer
             ' polyline intersects the outline (tolerance 0.01). The first match gives the top
             ' surface. For example, elevation 0.2 and thickness 0.25 give 0.45.
@@ -645,7 +645,7 @@ Namespace Tools
 
                         SetCursor(CursorType.SquareOutline)
 
-                        Dim vdPolylineFill = possibleRoom.A.ToVdPolyline(document, , , Polyline.ClosedFlagArgument.Closed)
+                        Dim vdPolylineFill = possibleRoom.A.ToVdPolyline(document, , , Geometry.Polyline.ClosedFlagArgument.Closed)
                         vdPolylineFill.HatchProperties = New vdHatchProperties(VdConstFill.VdFillModeSolid)
                         vdPolylineFill.HatchProperties.FillColor.AlphaBlending = Global.VelmeMex.Drawings.General.TransparencyToAlpha(CDbl(CType(Toolset.GetTool("RoomTransparency"), WindowsForms.Toolsets.NumericUpDown).Value))
                         vdPolylineFill.HatchProperties.FillColor.SystemColor = CType(Toolset.GetTool("RoomColor"), PopupColorPicker).SelectedColor
@@ -792,7 +792,7 @@ Namespace Tools
                 ' at the old index to keep the outline order.
                 Dim newVertexList = room.Polyline.Vertexes.Except({movingVertex}).ToList()
                 newVertexList.Insert(index, New Vertex(currentPoint))
-                retList.Add(New Polyline(newVertexList, True).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red))
+                retList.Add(New Geometry.Polyline(newVertexList, True).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red))
 
                 Return retList
             ElseIf movingPointCase = MovingPointCase.InPolyline Then
@@ -815,7 +815,7 @@ Namespace Tools
             ' Depending on the application, the preview is either a box the size of the legend or
             ' the room name as text.
             If Applications.Application.Current.Id = 22 Then
-                Return New Polyline(pt, room.LegendBoundingBox.Width, room.LegendBoundingBox.Height).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red)
+                Return New Geometry.Polyline(pt, room.LegendBoundingBox.Width, room.LegendBoundingBox.Height).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red)
             Else
                 Dim t As New vdText(vd.BaseControl.ActiveDocument, room.Name, pt.TogPoint, room.TextHeight)
                 t.HorJustify = CType(6, VdConstHorJust)

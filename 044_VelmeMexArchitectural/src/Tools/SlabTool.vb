@@ -709,7 +709,7 @@ Namespace Tools
         Private Sub AddSlabHole()
             ' Holes and ground contacts take the Z of the outer polyline. A skylight sits at the
             ' slab's AbsoluteTop.
-            Dim hole = New Polyline(True, _Points.ToArray).WithZ(SelectedSlab.OuterPolyline.Z)
+            Dim hole = New Geometry.Polyline(True, _Points.ToArray).WithZ(SelectedSlab.OuterPolyline.Z)
             ' The same-value Name change on the slab makes the slab part of the command along with
             ' the new polyline.
             Dim changes = New List(Of UndoableChange) From {UndoableChange.AddToList(hole, SelectedSlab.Holes), New UndoableChange(SelectedSlab, "Name", SelectedSlab.Name)}
@@ -720,7 +720,7 @@ Namespace Tools
         End Sub
 
         Private Sub AddSlabGroundContact()
-            Dim hole = New Polyline(True, _Points.ToArray).WithZ(SelectedSlab.OuterPolyline.Z)
+            Dim hole = New Geometry.Polyline(True, _Points.ToArray).WithZ(SelectedSlab.OuterPolyline.Z)
             Dim changes = New List(Of UndoableChange) From {UndoableChange.AddToList(hole, SelectedSlab.GroundContacts), New UndoableChange(SelectedSlab, "Name", SelectedSlab.Name, SelectedSlab.Name)}
             Dim command = New ModifyElementsCommand(changes, Strings("AddGroundContact") + SelectedSlab.Name)
             RaiseUndoableCommand(command)
@@ -729,7 +729,7 @@ Namespace Tools
         End Sub
 
         Private Sub AddSkylight()
-            Dim skylightGeometry = New Polyline(True, _Points.ToArray).WithZ(SelectedSlab.AbsoluteTop)
+            Dim skylightGeometry = New Geometry.Polyline(True, _Points.ToArray).WithZ(SelectedSlab.AbsoluteTop)
             Dim name = New Labeler(Building).GetNewSkylightName
             Dim skylight As New Skylight(name, skylightGeometry, SlabToolset.SelectedOpeningType, SelectedSlab)
             Dim changes = New List(Of UndoableChange) From {UndoableChange.AddToList(skylight, _Building.Elements), New UndoableChange(SelectedSlab, "Name", SelectedSlab.Name, SelectedSlab.Name)}

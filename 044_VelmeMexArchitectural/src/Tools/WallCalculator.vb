@@ -96,13 +96,13 @@ Namespace Tools
             End Get
         End Property
 
-        Public Function GetGroundContactPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Polyline
-            Dim wallPolyline As Polyline = _rectangle.Elongated(extraLengthTop, extraLengthBottom).ToPolyline
+        Public Function GetGroundContactPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Geometry.Polyline
+            Dim wallPolyline As Geometry.Polyline = _rectangle.Elongated(extraLengthTop, extraLengthBottom).ToPolyline
             If GroundLevelLine Is Nothing Then Return Nothing
             ' The first piece from CutBy is taken as the buried part and the last as the exposed
             ' part. GetRemainingWallPolyline relies on the same order, so both must change
             ' together.
-            Dim plines As IEnumerable(Of Polyline) = wallPolyline.CutBy(GroundLevelLine)
+            Dim plines As IEnumerable(Of Geometry.Polyline) = wallPolyline.CutBy(GroundLevelLine)
             ' A single piece means the ground line does not split the wall. The whole wall counts
             ' as buried only when both ground levels are at or above its top, otherwise nothing is
             ' buried.
@@ -116,17 +116,17 @@ Namespace Tools
                 Return plines.First
             End If
         End Function
-        Public Function GetRemainingWallPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Polyline
-            Dim wallPolyline As Polyline = _rectangle.Elongated(extraLengthTop, extraLengthBottom).ToPolyline
-            Dim plines As IEnumerable(Of Polyline) = wallPolyline.CutBy(GroundLevelLine)
+        Public Function GetRemainingWallPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Geometry.Polyline
+            Dim wallPolyline As Geometry.Polyline = _rectangle.Elongated(extraLengthTop, extraLengthBottom).ToPolyline
+            Dim plines As IEnumerable(Of Geometry.Polyline) = wallPolyline.CutBy(GroundLevelLine)
             If plines.Count = 1 Then
                 Return Nothing
             Else
                 Return plines.Last
             End If
         End Function
-        Public Function GetPositionedGroundContactPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Polyline
-            Dim positioned As Polyline = GetGroundContactPolyline(extraLengthTop, extraLengthBottom)
+        Public Function GetPositionedGroundContactPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Geometry.Polyline
+            Dim positioned As Geometry.Polyline = GetGroundContactPolyline(extraLengthTop, extraLengthBottom)
             If positioned Is Nothing Then Return Nothing
             ' After the X rotation, this small Z offset lies across the wall face, so the outline
             ' is pushed slightly off the wall plane.
@@ -145,8 +145,8 @@ Namespace Tools
             m.TranslateMatrix(_wall.LeftLine.ToPoint.WithZ(0).TogPoint)
             Return m
         End Function
-        Public Function GetPositionedRemainingWallPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Polyline
-            Dim positioned As Polyline = GetRemainingWallPolyline(extraLengthTop, extraLengthBottom)
+        Public Function GetPositionedRemainingWallPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Geometry.Polyline
+            Dim positioned As Geometry.Polyline = GetRemainingWallPolyline(extraLengthTop, extraLengthBottom)
             If positioned Is Nothing Then Return Nothing
             positioned.AddZ(0.01)
             positioned.TransformBy(GetPositioningMatrix)
@@ -154,7 +154,7 @@ Namespace Tools
         End Function
         Public ReadOnly Property AreaInGround As Double
             Get
-                Dim contactPolyline As Polyline = GetGroundContactPolyline()
+                Dim contactPolyline As Geometry.Polyline = GetGroundContactPolyline()
                 If contactPolyline Is Nothing Then Return 0
                 ' Abs because the sign of the area follows the outline's winding.
                 Return Math.Round(Math.Abs(contactPolyline.Area), 2)

@@ -113,9 +113,9 @@ Namespace Tools
                     End If
                 Case WallToolMode.CreateWall_FromPolyline
                     SetCursor(CursorType.Default)
-                    Dim pol As Polyline = GetPolylineFromPoint(pt)
+                    Dim pol As Geometry.Polyline = GetPolylineFromPoint(pt)
                     If pol IsNot Nothing Then
-                        ret.Add(pol.ToVdPolyline(document, Color.Blue, VdConstLineWeight.LW_100, Polyline.ClosedFlagArgument.LeaveAsIs))
+                        ret.Add(pol.ToVdPolyline(document, Color.Blue, VdConstLineWeight.LW_100, Geometry.Polyline.ClosedFlagArgument.LeaveAsIs))
                     Else
                         document.ToolTipText = SimpleLocalization.L("Select a polyline", "Επιλέξετε μία πολυγραμμή")
                     End If
@@ -176,9 +176,9 @@ Namespace Tools
         ''' open one is that close, and the result is Nothing when none is. drawingPolylines must
         ''' not be Nothing.
         ''' </summary>
-        Private Function GetPolylineFromPoint(ByVal point As Point) As Polyline
+        Private Function GetPolylineFromPoint(ByVal point As Point) As Geometry.Polyline
             Dim tolerance As Double = document.ActiveLayOut.PixelSize * 10
-            Dim result As Polyline = drawingPolylines.FirstOrDefault(Function(p) point.DistanceFromPolyline(p) < tolerance AndAlso Not p.IsClosed())
+            Dim result As Geometry.Polyline = drawingPolylines.FirstOrDefault(Function(p) point.DistanceFromPolyline(p) < tolerance AndAlso Not p.IsClosed())
             If result Is Nothing Then
                 result = drawingPolylines.FirstOrDefault(Function(p) point.DistanceFromPolyline(p) < tolerance AndAlso p.IsClosed)
             End If

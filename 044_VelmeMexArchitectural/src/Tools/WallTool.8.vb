@@ -260,7 +260,7 @@ Partial Public Class WallTool
     ''' <summary>
     ''' Returns an empty list when no slab on the active floor overlaps.
     ''' </summary>
-    Private Function GetSlabsBelow(b As Polyline) As List(Of Slab)
+    Private Function GetSlabsBelow(b As Geometry.Polyline) As List(Of Slab)
         Dim lInteractionSlabs As New List(Of Slab)
         Dim lBox As New Box(b)
         For Each s As Slab In _Building.GetSlabs(_Building.ActiveFloor)
@@ -276,7 +276,7 @@ Partial Public Class WallTool
 
         Return lInteractionSlabs
     End Function
-    Private Function GetSlabsAbove(b As Polyline) As List(Of Slab)
+    Private Function GetSlabsAbove(b As Geometry.Polyline) As List(Of Slab)
         Dim lInteractionSlabs As New List(Of Slab)
         Dim lBox As New Box(b)
         For Each s As Slab In _Building.GetSlabs(_Building.ActiveFloor)
@@ -296,7 +296,7 @@ Partial Public Class WallTool
     ''' Unlike the slab searches, beams are not filtered by elevation. Their bottom outline is what
     ''' gets tested against the footprint.
     ''' </summary>
-    Private Function GetBeamsAbove(b As Polyline) As List(Of Beam)
+    Private Function GetBeamsAbove(b As Geometry.Polyline) As List(Of Beam)
         Dim lInteractionBeams As New List(Of Beam)
         Dim lBox As New Box(b)
         For Each s As Beam In _Building.GetBeams(_Building.ActiveFloor)

@@ -144,7 +144,7 @@ Namespace Tools
                 allPolylines.AddRange(New VelmeMex.Architectural.Sketches.FloorplanSketcher(document).GetSketch(Floor.FloorPlan, False).Figures.OfType(Of vdPolyline).Select(Function(v) New Geometry.Polyline(v)))
             End If
             ' Add 2D drawing polylines 
-            allPolylines.AddRange(Floor.FloorElements.OfType(Of Architectural.Elements.PolylineElement).Select(Function(p) p.Polyline))
+            allPolylines.AddRange(Floor.FloorElements.OfType(Of Architectural.Elements.Polyline).Select(Function(p) p.Polyline))
             ' Add all slab outer polylines
             allPolylines.AddRange(Floor.FloorElements.OfType(Of Slab).Select(Function(p) p.OuterPolyline))
 

@@ -107,13 +107,13 @@ Public Class WallUpdater
 
     Private Function GetWallExtraParts(wall As Wall, roofFaceAbove As RoofFace) As IEnumerable(Of WallExtraPart)
 
-        Dim p As Polyline = New Polyline(True, roofFaceAbove.Points.ToArray).WithZ(0) 'determinar con p de la cara cuales partes del muro estan estrc. por arriba
-        Dim poligonos As List(Of Polyline) = wall.GrossPolyline.GetIntersections(p).ToList
+        Dim p As Geometry.Polyline = New Geometry.Polyline(True, roofFaceAbove.Points.ToArray).WithZ(0) 'determinar con p de la cara cuales partes del muro estan estrc. por arriba
+        Dim poligonos As List(Of Geometry.Polyline) = wall.GrossPolyline.GetIntersections(p).ToList
         Return poligonos.Select(Function(i) GetWallExtraPart(wall, roofFaceAbove, i))
 
     End Function
 
-    Private Function GetWallExtraPart(wall As Wall, roofFaceAbove As RoofFace, intersectionPolyline As Polyline) As WallExtraPart
+    Private Function GetWallExtraPart(wall As Wall, roofFaceAbove As RoofFace, intersectionPolyline As Geometry.Polyline) As WallExtraPart
         ' The top is lowered by 0.01 and made relative to the floor elevation.
         Dim extraTop = GetProjectedOn(intersectionPolyline, roofFaceAbove).WithExtraZ(-0.01 - wall.Floor.Elevation)
         extraTop.RemoveSameVertexes(0.001)
@@ -145,7 +145,7 @@ Public Class WallUpdater
 
     End Function
 
-    Private Function GetProjectedOn(polyline As Polyline, roofFace As RoofFace) As Polyline
+    Private Function GetProjectedOn(polyline As Geometry.Polyline, roofFace As RoofFace) As Geometry.Polyline
         Dim roofFacePlane = New Plane(roofFace.Points)
         Return polyline.ProjectOn(roofFacePlane)
     End Function

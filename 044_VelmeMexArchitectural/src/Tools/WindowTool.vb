@@ -565,7 +565,7 @@ Namespace Tools
 
             Dim l1 As New Line(p1, p2)
             Dim l2 As Line = l1.GetDisplaced(l1.Angle - Math.PI / 2, WallThickness)
-            Dim pol As New Polyline(p1, p2, l2.ToPoint, l2.FromPoint)
+            Dim pol As New Geometry.Polyline(p1, p2, l2.ToPoint, l2.FromPoint)
             Dim poly As vdPolyline = pol.ToVdPolyline(document)
             CType(poly, vdFigure).PenColor.SystemColor = System.Drawing.Color.Black
             result.Add(poly)

@@ -254,13 +254,13 @@ Public Class Animator
             ' sketched.
             If Math.Abs(State.DrawnLinesLength) < 0.001 Then Return Nothing
             Dim r As Room = e
-            Dim p As Polyline = r.Polyline
+            Dim p As Geometry.Polyline = r.Polyline
             If State.DrawnLinesLength < 25 Then
                 ' At a drawn length of 10 the argument is 10 / 25 * 100 = 40. From 25 upward the
                 ' full outline is used.
                 p = p.GetShrinked(State.DrawnLinesLength / 25 * 100)
             End If
-            Dim v As vdPolyline = p.ToVdPolyline(Document.vdDoc, r.Color, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, r.Color, False, "", Nothing)
+            Dim v As vdPolyline = p.ToVdPolyline(Document.vdDoc, r.Color, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, r.Color, False, "", Nothing)
             For Each pt As Global.VectorDraw.Geometry.Vertex In v.VertexList
                 ' Flattens the outline onto the floor elevation.
                 pt.z = r.Floor.Elevation
@@ -390,7 +390,7 @@ Public Class Animator
             Dim SnippetFigs As List(Of vdFigure) = door.FullPolyline.GetReduced(DrawnLength, d, System.Drawing.Color.Black)
             Figures2D.AddRange(SnippetFigs)
         Else
-            Figures2D.Add(door.FullPolyline.ToVdPolyline(d, Nothing, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
+            Figures2D.Add(door.FullPolyline.ToVdPolyline(d, Nothing, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Auto, Nothing, False, "", Nothing))
         End If
         Return Figures2D
     End Function

@@ -271,9 +271,9 @@ Partial Public NotInheritable Class Editor2D
                 ' DRAWING SKETCH ELEMENTS SPECIALIZED
                 For Each p As Object In data
                     Select Case True
-                        Case TypeOf p Is PolylineElement
+                        Case TypeOf p Is Elements.Polyline
                             Dim PolylineTool As Tools.PolylineTool = CType(GetTool("PolylineTool"), Tools.PolylineTool)
-                            propertyChanges.AddRange(PolylineTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, PolylineElement)))
+                            propertyChanges.AddRange(PolylineTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, Elements.Polyline)))
                         Case TypeOf p Is Elements.Rectangle
                             Dim RectangleTool As Tools.RectangleTool = CType(GetTool("RectangleTool"), Tools.RectangleTool)
                             propertyChanges.AddRange(RectangleTool.PropertyGridButtonClicked(_XPGrid, propertyData.Path, CType(p, Elements.Rectangle)))
@@ -307,8 +307,8 @@ Partial Public NotInheritable Class Editor2D
         If TypeOf sender.Source Is IList(Of Object) AndAlso DirectCast(sender.Source, IList(Of Object)).Count = 1 Then
             Dim ActiveObject1 As Object = DirectCast(sender.Source, IList(Of Object))(0)
             Select Case True
-                Case TypeOf ActiveObject1 Is PolylineElement
-                    Dim e As PolylineElement = CType(ActiveObject1, PolylineElement)
+                Case TypeOf ActiveObject1 Is Elements.Polyline
+                    Dim e As Elements.Polyline = CType(ActiveObject1, Elements.Polyline)
                     Tools.PolylineTool.PropertyGridListIndexChanged(sender, listprodata, ActiveObject, ActiveIndex)
                     ' Only the edited polyline is resketched after its list changes.
                     ActiveFloorSketch.Resketch(Nothing, Nothing, New List(Of Element) From {e}, True, True)

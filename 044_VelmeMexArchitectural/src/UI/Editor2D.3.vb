@@ -177,7 +177,7 @@ Namespace UI
                         Dim annotationTool As Tools.AnnotationTool = DirectCast(GetTool("AnnotationTool"), Tools.AnnotationTool)
                         UpdateHelp(annotationTool.Name)
                         annotationTool.InitializePropertyGrid(_XPGrid, selection)
-                    Case TypeOf o(0) Is PolylineElement
+                    Case TypeOf o(0) Is Polyline
                         Dim polylineTool As Tools.PolylineTool = DirectCast(GetTool("PolylineTool"), Tools.PolylineTool)
                         UpdateHelp(polylineTool.Name)
                         polylineTool.InitializePropertyGrid(_XPGrid, selection)

@@ -11,16 +11,16 @@ Imports vdControls
 Namespace UI
 Public Class frmRoomPolylineInvalidPoints
 
-    Private _Polyline As Polyline
+    Private _Polyline As Geometry.Polyline
     Private _InvalidPoints As List(Of Point)
     Private _Overlaps As List(Of Line)
-    Private _RoomOverlaps As List(Of Polyline)
+    Private _RoomOverlaps As List(Of Geometry.Polyline)
 
     ''' <summary>
     ''' title and message fill the caption and text box. Any of the three marker lists may be
     ''' Nothing, which skips that kind of marker.
     ''' </summary>
-    Public Sub New(ByVal title As String, ByVal message As String, ByVal polyline As Polyline, ByVal invalidPoints As List(Of Point), ByVal overlaps As List(Of Line), ByVal roomOverlaps As List(Of Polyline))
+    Public Sub New(ByVal title As String, ByVal message As String, ByVal polyline As Geometry.Polyline, ByVal invalidPoints As List(Of Point), ByVal overlaps As List(Of Line), ByVal roomOverlaps As List(Of Geometry.Polyline))
 
         InitializeComponent()
 
@@ -91,8 +91,8 @@ Public Class frmRoomPolylineInvalidPoints
 
 
         If _RoomOverlaps IsNot Nothing Then
-            For Each overlapPolyline As Polyline In _RoomOverlaps
-                Dim p As vdPolyline = overlapPolyline.ToVdPolyline(document, Color.Red, VdConstLineWeight.vdLw100, Polyline.ClosedFlagArgument.ClosedFill, Color.Red)
+            For Each overlapPolyline As Geometry.Polyline In _RoomOverlaps
+                Dim p As vdPolyline = overlapPolyline.ToVdPolyline(document, Color.Red, VdConstLineWeight.vdLw100, Geometry.Polyline.ClosedFlagArgument.ClosedFill, Color.Red)
                 document.Model.Entities.Add(p)
 
                 'Add label

@@ -7,7 +7,7 @@ Public Class frmSlabExposedPerimeter
 
     Private surface As Elements.Surface
     Private exposed, adjacent As List(Of Line)
-    Private otherPerimeters As List(Of Tuple(Of Polyline, String))
+    Private otherPerimeters As List(Of Tuple(Of Geometry.Polyline, String))
 
     Public Sub New()
         InitializeComponent()
@@ -16,7 +16,7 @@ Public Class frmSlabExposedPerimeter
     Public Sub New(ByVal surface As Elements.Surface,
                    exposedSegments As IEnumerable(Of Line),
                    adjacentSegments As IEnumerable(Of Line),
-                   otherPerimeters As IEnumerable(Of Tuple(Of Polyline, String)))
+                   otherPerimeters As IEnumerable(Of Tuple(Of Geometry.Polyline, String)))
         InitializeComponent()
 
         Me.surface = surface

@@ -327,16 +327,16 @@ Namespace Elements
 
             If Building IsNot Nothing AndAlso Building.ViewSettings.DebugBoundingBoxes Then
                 Dim BoundingBoxPoly As vdPolyline =
-                    BoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
+                    BoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Geometry.Polyline.ClosedFlagArgument.Closed)
                 BoundingBoxPoly.Label = "099"
 
                 Dim ElementBoundingBoxPoly As vdPolyline =
-                    ElementBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
+                    ElementBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Geometry.Polyline.ClosedFlagArgument.Closed)
                 ElementBoundingBoxPoly.Label = "099"
 
 
                 Dim vdLegendPoly As vdPolyline =
-                    LegendBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Polyline.ClosedFlagArgument.Closed)
+                    LegendBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VdConstLineWeight.vdLW_0, Geometry.Polyline.ClosedFlagArgument.Closed)
                 vdLegendPoly.Label = "099"
                 Sk.Figures.Add(BoundingBoxPoly)
                 Sk.Figures.Add(ElementBoundingBoxPoly)

@@ -20,7 +20,7 @@ Public Class CableLine
     End Sub
 
     Private _Elevation As New TDouble(2.2, "m", "N3", 0, Decimal.MaxValue, 0.1, "", "", True, "Cat_Geometry")
-    Private _Polyline As New Polyline
+    Private _Polyline As New Geometry.Polyline
 
     Private _Color As New TColor(Color.Black, True, "", "", "Cat_Appearance")
     Private _PenWidth As New TDouble(0, "", "N3", 0, 5, 0.01, "", "Το πάχος σχεδίασης σε drawing units", True, "Cat_Appearance")
@@ -43,11 +43,11 @@ Public Class CableLine
 
     Private _CableFormSchema As SchemaInfo = SchemaInfo.GetSchemaInfo("", "", "", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "Cat_Electrical", SchemaInfo.PropType.String)
 
-    Public Property Polyline As Polyline
+    Public Property Polyline As Geometry.Polyline
         Get
             Return _Polyline
         End Get
-        Set(value As Polyline)
+        Set(value As Geometry.Polyline)
             _Polyline = value
         End Set
     End Property
@@ -328,7 +328,7 @@ Public Class CableLine
         End Get
     End Property
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 

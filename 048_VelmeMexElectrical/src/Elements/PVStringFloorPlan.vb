@@ -597,7 +597,7 @@ Public Class PVStringFloorPlan
         Return Me.GetEnclosingPolyline.Includes(p)
     End Function
 
-    Public Overrides Function Overlaps(other As Element) As Polyline
+    Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
         Return Nothing
     End Function
 
@@ -782,7 +782,7 @@ Public Class PVStringFloorPlan
         End Get
     End Property
 
-    Public Function GetEnclosingPolyline() As Polyline
+    Public Function GetEnclosingPolyline() As Geometry.Polyline
         ' The box is built at the origin in the grid's own plane, then tilted, rotated and moved
         ' by the same matrix as the generated panels.
         Dim pl = New VelmeMex.Geometry.Box(VelmeMex.Geometry.Point.Zero, TotalWidth, TotalHeight).ToPolyline

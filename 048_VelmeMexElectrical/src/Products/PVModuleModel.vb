@@ -341,17 +341,17 @@ Namespace Products
                     Dim p4 = p3.Polar(-System.Math.PI / 2, h)
 
                     ' frame polylines
-                    Dim plFrameOuter = New Polyline(True, p11, p4, p3, p2)
+                    Dim plFrameOuter = New Geometry.Polyline(True, p11, p4, p3, p2)
                     ' The outer outline stays at Z = 0 and this copy is lifted to the module
                     ' depth. The faces joining them form the frame sides.
-                    Dim plFrame = New Polyline(True, p11, p4, p3, p2) With {.Z = th}
+                    Dim plFrame = New Geometry.Polyline(True, p11, p4, p3, p2) With {.Z = th}
 
                     ' surface polyline
                     Dim p21 = p11.Polar(System.Math.PI / 4, dC)
                     Dim p22 = p2.Polar(-System.Math.PI / 4, dC)
                     Dim p23 = p3.Polar(5 * System.Math.PI / 4, dC)
                     Dim p24 = p4.Polar(3 * System.Math.PI / 4, dC)
-                    Dim plSurface = New Polyline(True, p21, p24, p23, p22) With {.Z = th}
+                    Dim plSurface = New Geometry.Polyline(True, p21, p24, p23, p22) With {.Z = th}
 
                     ' inserting faces
                     If CylinderResolution >= 12 Then
@@ -453,7 +453,7 @@ Namespace Products
             Dim p22 = p11.Polar(System.Math.PI + rot, Warray)
 
             ' The corners run base left, base right, shadow right and shadow left.
-            Dim pl = New Polyline(True, p21, pArr, p11, p22)
+            Dim pl = New Geometry.Polyline(True, p21, pArr, p11, p22)
 
             ' creating faces from shading polylines
             list = pl.To3DFaces(doc, solarSettings.ShadeColor).Cast(Of vdFigure).ToList

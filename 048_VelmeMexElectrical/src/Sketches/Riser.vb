@@ -153,7 +153,7 @@ Namespace Sketches
 			Dim TopRight = TopLeft.PolarRight(itemdata.Width)
 			Dim BottomRight = TopRight.PolarDown(itemdata.Height)
 			Dim BottomLeft = TopLeft.PolarDown(itemdata.Height)
-			Dim pln = Document.CreatePline(True, PenColors.White, 0.5F, "0", {TopLeft.TogPoint(), TopRight.TogPoint(), BottomRight.TogPoint(), BottomLeft.TogPoint()}, Polyline.ClosedFlagArgument.Closed, True, Nothing, Drawings.Constants.LineTypes.SOLID, 1, "")
+			Dim pln = Document.CreatePline(True, PenColors.White, 0.5F, "0", {TopLeft.TogPoint(), TopRight.TogPoint(), BottomRight.TogPoint(), BottomLeft.TogPoint()}, Geometry.Polyline.ClosedFlagArgument.Closed, True, Nothing, Drawings.Constants.LineTypes.SOLID, 1, "")
 			pln.FilletRadius(1)
 			fg.AddFigure(pln)
 
@@ -201,7 +201,7 @@ Namespace Sketches
 				Dim g5 = g2.Polar(Down, _EDS.DeviceNameTextHeight * 2)
 
 				fg.AddFigure(Document.CreateLine(True, PenColors.BlueSky, 0, "0", g1, g2, Drawings.Constants.LineTypes.SOLID))
-				fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {g3, g2, g4}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+				fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {g3, g2, g4}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 				fg.AddFigure(Document.CreateMultilineText(True, $"{_Strings.LocalizedString("ToTransformerSet")}: {trafo.ShortName}{vbNewLine}{_Strings.LocalizedString("ToDistributionSwitchBoard")}: {trafo.Pinakas.ShortName}", g5, _EDS.DeviceNameTextHeight, _EDS.BoxWidth, 0, PenColors.BlueSky, VectorDraw.Professional.Constants.VdConstHorJust.VdTextHCenter, VectorDraw.Professional.Constants.VdConstVerJust.VdTextVTop, "0"))
 			Else
 				Dim atraNames As New Dictionary(Of String, String) From {
@@ -348,11 +348,11 @@ Namespace Sketches
 			End If
 
 			Dim pm1 = p1a.Middle(p4) : Dim _pm11 = pm1.PolarUp(1) : Dim _pm12 = pm1.PolarDown(1) : Dim _pm13 = pm1.PolarRight(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 			Dim pm2 = p2.Middle(p22) : Dim _pm21 = pm2.PolarLeft(1) : Dim _pm22 = pm2.PolarRight(1) : Dim _pm23 = pm2.PolarDown(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p4.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p4.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 
 			If cable IsNot Nothing Then
 				Dim text = $"{cable.Form}{vbNewLine}L = {cable.Length:N2} m  ΔU = {cable.DU:N2} %"
@@ -379,11 +379,11 @@ Namespace Sketches
 			Dim _pm11 = pm1.PolarUp(1)
 			Dim _pm12 = pm1.PolarDown(1)
 			Dim _pm13 = pm1.PolarRight(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm11.TogPoint, _pm12.TogPoint, _pm13.TogPoint, _pm11.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 			Dim pm2 = p2.Middle(p22)
 			Dim _pm21 = pm2.PolarLeft(1) : Dim _pm22 = pm2.PolarRight(1) : Dim _pm23 = pm2.PolarDown(2)
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
-			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p1b.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {_pm21.TogPoint, _pm22.TogPoint, _pm23.TogPoint, _pm21.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
+			fg.AddFigure(Document.CreatePline(True, PenColors.BlueSky, 0, "0", {p1.TogPoint, p1a.TogPoint, p1b.TogPoint, p5.TogPoint, p22.TogPoint, p2.TogPoint}, Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Drawings.Constants.LineTypes.SOLID, 1, ""))
 		End Sub
 
 		' Returns topleft point of the node box

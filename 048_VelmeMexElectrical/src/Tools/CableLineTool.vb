@@ -525,7 +525,7 @@ Class CableLineTool
             Next
         End If
         LastAddedCableLine = New CableLine(_Project.Building.ActiveFloor)
-        LastAddedCableLine.Polyline = New Polyline(points, False)
+        LastAddedCableLine.Polyline = New Geometry.Polyline(points, False)
         LastAddedCableLine.Name = $"{_Strings.LocalizedString("Line")}-{_Project.GetBuildingCableLines.Count + 1}"
         LastAddedCableLine.Pinakas = _CableLine.Pinakas
         LastAddedCableLine.Circuit = _CableLine.Circuit
@@ -870,9 +870,9 @@ Class CableLineTool
     ''' </summary>
     Private Function GetSuggestedPath(ByVal SymbolPoint As aPoint, ByVal PinakasPoint As aPoint) As SuggestedPath
         Dim RoomsStibades = GetRoomsLeastCongestedStibades()
-        Dim RoomsStibadesSansSnapPoints = New List(Of Polyline)
+        Dim RoomsStibadesSansSnapPoints = New List(Of Geometry.Polyline)
         For Each Stibada In RoomsStibades
-            RoomsStibadesSansSnapPoints.Add(New Polyline(Stibada))
+            RoomsStibadesSansSnapPoints.Add(New Geometry.Polyline(Stibada))
         Next
 
         Dim SymbolPolyline = GetPolylineFromPoint(SymbolPoint, RoomsStibadesSansSnapPoints)
@@ -917,7 +917,7 @@ Class CableLineTool
         Dim SuggestedNodes = Pathfinder.Dijkstra(GraphSymbolPoint, GraphPinakasPoint)
         If SuggestedNodes Is Nothing OrElse SuggestedNodes.Count < 2 Then Return Nothing
 
-        Dim SuggestedPolylines As New List(Of Polyline)
+        Dim SuggestedPolylines As New List(Of Geometry.Polyline)
         Dim SuggestedPoints As New List(Of aPoint)
         For Each n In SuggestedNodes
             SuggestedPoints.Add(New aPoint(n.x, n.y, 0, _Project.Building.LengthUnit, Nothing))
@@ -983,9 +983,9 @@ Class CableLineTool
     ''' Takes one offset per room, so the route graph uses the least-used offset in each room. Rooms
     ''' without offsets contribute nothing.
     ''' </summary>
-    Private Function GetRoomsLeastCongestedStibades() As List(Of Polyline)
+    Private Function GetRoomsLeastCongestedStibades() As List(Of Geometry.Polyline)
         Dim CablePoints = GetAllCablePoints()
-        Dim Stibades As New List(Of Polyline)
+        Dim Stibades As New List(Of Geometry.Polyline)
         For Each rInfo In _RoomInfo
             Dim s2 = rInfo.Value.GetLeastCongestedStibada(CablePoints)
             If s2 IsNot Nothing Then
@@ -995,8 +995,8 @@ Class CableLineTool
         Return Stibades
     End Function
 
-    Private Function GetPolylineFromPoint(p As Point, polylines As List(Of Polyline)) As Polyline
-        For Each l As Polyline In polylines
+    Private Function GetPolylineFromPoint(p As Point, polylines As List(Of Geometry.Polyline)) As Geometry.Polyline
+        For Each l As Geometry.Polyline In polylines
             If l.Includes(p) OrElse l.IsPointOnPolyline(p, 0.0001) Then Return l
         Next
         Return Nothing
@@ -1179,7 +1179,7 @@ Class CableLineTool
         Next
         CableLinePoints.Add(New aPoint(actPoint))
         Dim points As List(Of Point) = OrderPoints(CableLinePoints)
-        Dim pline = New Polyline(points, False)
+        Dim pline = New Geometry.Polyline(points, False)
         Dim vdPline As vdPolyline = pline.ToVdPolyline(document)
         vdPline.PenColor.SystemColor = Color.Red
         Return vdPline
@@ -1335,10 +1335,10 @@ Class CableLineTool
     ''' where a click accepts it.
     ''' </summary>
     Public Class SuggestedPath
-        Private _SelectionAreas As List(Of Polyline)
+        Private _SelectionAreas As List(Of Geometry.Polyline)
         Public Points As List(Of aPoint)
         Public Figures As List(Of vdFigure)
-        Public Sub New(fFigures As List(Of vdFigure), lSelectionAreas As List(Of Polyline), lpoints As List(Of aPoint))
+        Public Sub New(fFigures As List(Of vdFigure), lSelectionAreas As List(Of Geometry.Polyline), lpoints As List(Of aPoint))
             Figures = fFigures
             _SelectionAreas = lSelectionAreas
             Points = lpoints
@@ -1402,7 +1402,7 @@ Class CableLineTool
             Next
             Return lStibada
         End Function
-        Private Function PointsOnPolyline(p As Polyline, Points As List(Of Point)) As Integer
+        Private Function PointsOnPolyline(p As Geometry.Polyline, Points As List(Of Point)) As Integer
             Dim Count As Integer = 0
             For Each cp In Points
                 If p.IsPointOnPolyline(cp, 0.0001) Then Count += 1
@@ -1415,9 +1415,9 @@ Class CableLineTool
     ''' A room offset polyline carrying the points where the room's symbol anchors project onto it.
     ''' </summary>
     Public Class Stibada
-        Inherits Polyline
+        Inherits Geometry.Polyline
         Public SymbolSnapPoints As List(Of StibadaSymbolSnapPoint)
-        Public Sub New(p As Polyline)
+        Public Sub New(p As Geometry.Polyline)
             MyBase.New(p)
             SymbolSnapPoints = New List(Of StibadaSymbolSnapPoint)
         End Sub
@@ -1752,7 +1752,7 @@ Class CableLineTool
                     ' Only the first room whose outline contains the point is tried. The loop
                     ' exits whether or not an offset was within pixelOff.
                     If room.Polyline.Includes(CurrentPoint) Then
-                        Dim offsets = New List(Of Polyline)
+                        Dim offsets = New List(Of Geometry.Polyline)
                         Dim minDistance As Double = 9999
                         Dim projected As Point = Nothing
                         Dim idx As Integer = -1
@@ -1846,7 +1846,7 @@ Class CableLineTool
                     Dim lSensitivity As Double = 0.05
                     For Each room In Rooms
                         If room.Polyline.Includes(CurrentPoint) Then
-                            Dim offsets = New List(Of Polyline)
+                            Dim offsets = New List(Of Geometry.Polyline)
                             Dim minDistance As Double = 9999
                             Dim projected As Point = Nothing
                             Dim idx As Integer = -1

@@ -19,10 +19,10 @@ Namespace Tools
         ''' Collects bridge lines between every pair of polylines, projecting the vertices of each
         ''' onto the other.
         ''' </summary>
-        Private Shared Function GetPolylineBridges(Polylines As List(Of Polyline)) As List(Of Line)
+        Private Shared Function GetPolylineBridges(Polylines As List(Of Geometry.Polyline)) As List(Of Line)
             ' With fewer than two polylines there is no pair, so the result is empty.
             If Polylines.Count < 2 Then Return New List(Of Line)
-            Dim combis = VelmeMex.Math.Combination(Of Polyline).GetAllPossible(Polylines.ToArray, 2)
+            Dim combis = VelmeMex.Math.Combination(Of Geometry.Polyline).GetAllPossible(Polylines.ToArray, 2)
             Dim combisList = combis.ToList
             Dim lines As List(Of Line) = combisList.SelectMany(Function(combi)
                                                                    Dim sublines As List(Of Line) = GetPolylineBridges(combi.Items(0), combi.Items(1))
@@ -39,7 +39,7 @@ Namespace Tools
         ''' Returns one line per vertex of p1 that has a projection on p2. The line runs from the
         ''' vertex to the projected point.
         ''' </summary>
-        Private Shared Function GetPolylineBridges(p1 As Polyline, p2 As Polyline) As List(Of Line)
+        Private Shared Function GetPolylineBridges(p1 As Geometry.Polyline, p2 As Geometry.Polyline) As List(Of Line)
             Dim lines As New List(Of Line)
             For Each v As Vertex In p1.Vertexes
                 ' A vertex without a projection returns Nothing and is skipped, so the result can
@@ -52,10 +52,10 @@ Namespace Tools
             Return lines
         End Function
 
-        Public Shared Function GetBridgedPolylinesGraph_OLD(Polylines As List(Of Polyline)) As Geometry.Graph
+        Public Shared Function GetBridgedPolylinesGraph_OLD(Polylines As List(Of Geometry.Polyline)) As Geometry.Graph
             Dim lines As List(Of Line) = GetPolylineBridges(Polylines)
             For Each line In lines
-                For Each l As Polyline In Polylines
+                For Each l As Geometry.Polyline In Polylines
                     If Not l.HasSameVertex(line.FromPoint) AndAlso l.IsPointOnPolyline(line.FromPoint, 0.0001) Then l.InsertVertex(line.FromPoint, Nothing)
                     If Not l.HasSameVertex(line.ToPoint) AndAlso l.IsPointOnPolyline(line.ToPoint, 0.0001) Then l.InsertVertex(line.ToPoint, Nothing)
                 Next
@@ -86,13 +86,13 @@ Namespace Tools
         ''' Builds nodes from all polyline vertices. Each outline becomes a closed ring, and the
         ''' rings are joined by the bridge lines.
         ''' </summary>
-        Public Shared Function GetBridgedPolylinesGraph(Polylines As List(Of Polyline)) As List(Of Graphs.Node)
+        Public Shared Function GetBridgedPolylinesGraph(Polylines As List(Of Geometry.Polyline)) As List(Of Graphs.Node)
             Dim lines As List(Of Line) = GetPolylineBridges(Polylines)
             ' Bridge ends are inserted as real vertices into the input polylines, which are
             ' changed in place. Without this, GetNode below could not find a node at a bridge end,
             ' and that bridge would be dropped.
             For Each line In lines
-                For Each l As Polyline In Polylines
+                For Each l As Geometry.Polyline In Polylines
                     ' The HasSameVertex check keeps an end that already is a vertex from being
                     ' inserted twice. 0.0001 is the on-polyline tolerance.
                     If Not l.HasSameVertex(line.FromPoint) AndAlso l.IsPointOnPolyline(line.FromPoint, 0.0001) Then l.InsertVertex(line.FromPoint, Nothing)
@@ -184,7 +184,7 @@ Namespace Tools
         ''' them. Marker outlines are appended to Selection. A path with fewer than two points gives
         ''' an empty list.
         ''' </summary>
-        Public Shared Function GetPathSketch(path As List(Of VelmeMex.Geometry.Graph.Vertex), document As VectorDraw.Professional.vdObjects.vdDocument, recomendedPathText As String, ByRef Selection As List(Of Polyline)) As List(Of vdFigure)
+        Public Shared Function GetPathSketch(path As List(Of VelmeMex.Geometry.Graph.Vertex), document As VectorDraw.Professional.vdObjects.vdDocument, recomendedPathText As String, ByRef Selection As List(Of Geometry.Polyline)) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
             For i As Integer = 0 To path.Count - 2
                 Dim l As New vdFigures.vdLine
@@ -240,7 +240,7 @@ Namespace Tools
         ''' <summary>
         ''' Same drawing as the vertex overload, but for a path of Graphs.Node.
         ''' </summary>
-        Public Shared Function GetPathSketch(path As List(Of Graphs.Node), document As VectorDraw.Professional.vdObjects.vdDocument, recomendedPathText As String, ByRef Selection As List(Of Polyline)) As List(Of vdFigure)
+        Public Shared Function GetPathSketch(path As List(Of Graphs.Node), document As VectorDraw.Professional.vdObjects.vdDocument, recomendedPathText As String, ByRef Selection As List(Of Geometry.Polyline)) As List(Of vdFigure)
             Dim res As New List(Of vdFigure)
             For i As Integer = 0 To path.Count - 2
                 Dim l As New vdFigures.vdLine

@@ -773,7 +773,7 @@ Friend Class EquipmentTool
             ReturnValue.Add(Text)
         Else
 
-            Dim b As Polyline = eq.BoundingBox.ToPolyline.GetDisplaced(New Line(DownPoint, CurrentPoint))
+            Dim b As Geometry.Polyline = eq.BoundingBox.ToPolyline.GetDisplaced(New Line(DownPoint, CurrentPoint))
 
             ReturnValue.Add(b.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Gray, 0, Geometry.Polyline.ClosedFlagArgument.Closed, Nothing, False))
 

@@ -571,7 +571,7 @@ Public Class PV_StringTool
 		Return result
 	End Function
 
-	Private Function AddXOn(rectangle As Polyline, color As System.Drawing.Color, lineWeight As VdConstLineWeight) As List(Of vdPrimaries.vdFigure)
+	Private Function AddXOn(rectangle As Geometry.Polyline, color As System.Drawing.Color, lineWeight As VdConstLineWeight) As List(Of vdPrimaries.vdFigure)
 		' This assumes four vertices in order around the rectangle, so 0-2 and 1-3 are its
 		' diagonals.
 		Return {New Line(rectangle.Vertexes(0), rectangle.Vertexes(2)).ToVdline(Me.document, color, lineWeight),

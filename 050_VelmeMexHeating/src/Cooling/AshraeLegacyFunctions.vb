@@ -90,17 +90,17 @@ Public Class AshraeLegacyFunctions
                             Dim windowLength As Double = window.FootPrint.Length
                             Dim windowHeight As Double = window.OuterPolyline.HeightSpan.Length
 
-                            Dim shadowOverhang As Polyline = Nothing
-                            Dim windowOverhang As Polyline = Nothing
+                            Dim shadowOverhang As Geometry.Polyline = Nothing
+                            Dim windowOverhang As Geometry.Polyline = Nothing
                             Dim overhangShadeArea As Double = 0.0
-                            Dim shadowLeftFin As Polyline = Nothing
-                            Dim windowLeftFin As Polyline = Nothing
+                            Dim shadowLeftFin As Geometry.Polyline = Nothing
+                            Dim windowLeftFin As Geometry.Polyline = Nothing
                             Dim leftFinShadeArea As Double = 0.0
-                            Dim shadowRightFin As Polyline = Nothing
-                            Dim windowRightFin As Polyline = Nothing
+                            Dim shadowRightFin As Geometry.Polyline = Nothing
+                            Dim windowRightFin As Geometry.Polyline = Nothing
                             Dim rightFinShadeArea As Double = 0.0
-                            Dim shadowPolylines As List(Of Polyline) = Nothing
-                            Dim windowPolylines As List(Of Polyline) = Nothing
+                            Dim shadowPolylines As List(Of Geometry.Polyline) = Nothing
+                            Dim windowPolylines As List(Of Geometry.Polyline) = Nothing
                             Dim totalShadeArea As Double = 0.0
 
                             shadingCoefficient = 0
@@ -174,17 +174,17 @@ Public Class AshraeLegacyFunctions
 
                 If Not (localShadingDevice Is Nothing) Then
 
-                    Dim shadowOverhang As Polyline = Nothing
-                    Dim windowOverhang As Polyline = Nothing
+                    Dim shadowOverhang As Geometry.Polyline = Nothing
+                    Dim windowOverhang As Geometry.Polyline = Nothing
                     Dim overhangShadeArea As Double = 0.0
-                    Dim shadowLeftFin As Polyline = Nothing
-                    Dim windowLeftFin As Polyline = Nothing
+                    Dim shadowLeftFin As Geometry.Polyline = Nothing
+                    Dim windowLeftFin As Geometry.Polyline = Nothing
                     Dim leftFinShadeArea As Double = 0.0
-                    Dim shadowRightFin As Polyline = Nothing
-                    Dim windowRightFin As Polyline = Nothing
+                    Dim shadowRightFin As Geometry.Polyline = Nothing
+                    Dim windowRightFin As Geometry.Polyline = Nothing
                     Dim rightFinShadeArea As Double = 0.0
-                    Dim shadowPolylines As List(Of Polyline) = Nothing
-                    Dim windowPolylines As List(Of Polyline) = Nothing
+                    Dim shadowPolylines As List(Of Geometry.Polyline) = Nothing
+                    Dim windowPolylines As List(Of Geometry.Polyline) = Nothing
                     Dim totalShadeArea As Double = 0.0
 
                     shadingCoefficient = VelmeMex.Architectural.ShadingCalculations.GetHourShadeCoefficientFromLocalShading(localShadingDevice, room.Project.Location.Latitude, EnaMera, Te_Solar, azimuthWindow, windowLength, windowHeight, 90.0,

@@ -1109,7 +1109,7 @@ Namespace Elements
             Return Me._ElementBoundingBox.IsInside(window) OrElse (Me.IsLegendVisible AndAlso Me._LegendBoundingBox.IsInside(window))
         End Function
 
-        Public Overrides Function Overlaps(ByVal other As Element) As Polyline
+        Public Overrides Function Overlaps(ByVal other As Element) As Geometry.Polyline
             Return Nothing
         End Function
 
@@ -1146,9 +1146,9 @@ Namespace Elements
         Public Overrides Function GetOutline(ByVal Document As vdDocument , ByVal color As Color , ByVal mouseDownPoint As aPoint) As List(Of vdFigure)
             Dim result As New List(Of vdFigure)
             If Me.LegendBoundingBox.IsPointInside(mouseDownPoint, 0.00) Then
-                result.Add(CType(Me.LegendBoundingBox.ToPolyline.ToVdPolyline(Document , color , VdConstLineWeight.LW_0 , Polyline.ClosedFlagArgument.Closed , Nothing , False , "" , Nothing) , vdFigure))
+                result.Add(CType(Me.LegendBoundingBox.ToPolyline.ToVdPolyline(Document , color , VdConstLineWeight.LW_0 , Geometry.Polyline.ClosedFlagArgument.Closed , Nothing , False , "" , Nothing) , vdFigure))
             Else
-                result.Add(CType(Me.ElementBoundingBox.ToPolyline.ToVdPolyline(Document , color , VdConstLineWeight.LW_0 , Polyline.ClosedFlagArgument.Closed , Nothing , False , "" , Nothing) , vdFigure))
+                result.Add(CType(Me.ElementBoundingBox.ToPolyline.ToVdPolyline(Document , color , VdConstLineWeight.LW_0 , Geometry.Polyline.ClosedFlagArgument.Closed , Nothing , False , "" , Nothing) , vdFigure))
             End If
             Return result
         End Function

@@ -827,7 +827,7 @@ Namespace Elements
                    (IsLegendVisible AndAlso _LegendBoundingBox.IsInside(window))
         End Function
 
-        Public Overrides Function Overlaps(other As Element) As Polyline
+        Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
             Return Nothing
         End Function
 

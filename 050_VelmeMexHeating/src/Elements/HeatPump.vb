@@ -456,7 +456,7 @@ Namespace Elements
             Dim tLength As Double = Units.ConvertDimensionsToLength(Me.Model.OU_Length, Me.Building.LengthUnit)
             Dim tDepth As Double = Units.ConvertDimensionsToLength(Me.Model.OU_Depth, Me.Building.LengthUnit)
             Dim newRectangle As Geometry.Rectangle = New Geometry.Rectangle(tLength, tDepth, Me.Point, Me.Angle)
-            Dim tBox As New Box(New Polyline() {newRectangle.ToPolyline})
+            Dim tBox As New Box(New Geometry.Polyline() {newRectangle.ToPolyline})
             Return tBox
         End Function
 
@@ -464,7 +464,7 @@ Namespace Elements
             Dim tLength As Double = Units.ConvertDimensionsToLength(Me.Model.IU_Length, Me.Building.LengthUnit)
             Dim tDepth As Double = Units.ConvertDimensionsToLength(Me.Model.IU_Depth, Me.Building.LengthUnit)
             Dim newRectangle As Geometry.Rectangle = New Geometry.Rectangle(tLength, tDepth, Me.IndoorPoint, Me.IndoorAngle)
-            Dim tBox As New Box(New Polyline() {newRectangle.ToPolyline})
+            Dim tBox As New Box(New Geometry.Polyline() {newRectangle.ToPolyline})
             Return tBox
         End Function
 
@@ -895,7 +895,7 @@ Namespace Elements
             Dim selectedGraphTwout As Integer = graph_Tw_out.FirstOrDefault(Function(n As Integer) n >= Two)
 
             'Heating power curve
-            Dim QH_curve_pe As New Polyline
+            Dim QH_curve_pe As New Geometry.Polyline
             Dim curveName As String = ""
 
             If HeatingCapacitySource = HeatingCapacityPointsSource.MaxCapacityTable Then
@@ -912,7 +912,7 @@ Namespace Elements
                             Select New Geometry.Point(p.Ta, p.Capacity, 0)).ToList
 
 
-                    QH_curve_pe = New Polyline(graphPoints)
+                    QH_curve_pe = New Geometry.Polyline(graphPoints)
 
                     Products.ModelDrawings.AddPowerInputPolyline(c, pointsList, CurveType.Heating, selectedGraphTwout, ShowDonutsOnCurvesFlag)
                 End If
@@ -925,7 +925,7 @@ Namespace Elements
 
             End If
 
-            Dim QN_line_pe As Polyline = GetDemandPolyline()
+            Dim QN_line_pe As Geometry.Polyline = GetDemandPolyline()
             Dim qn_pe_line As String = String.Format("{0} (QΝ)", VelmeMex.Applications.SimpleLocalization.L("Flat Ηeating Demand", "Θερμική Ζήτηση διαμερίσματος"))
             c.AddPolyline(QN_line_pe, qn_pe_line, Color.Magenta, LineTypes.Dashed, 0.5, Charts.Element.FillPatterns.None)
 
@@ -934,7 +934,7 @@ Namespace Elements
 
             ' Only the first intersection returned is used for the classification and the heater
             ' steps.
-            Dim interections As List(Of Polyline.IntersectionData) = QH_curve_pe.IntersectionsData(QN_line_pe)
+            Dim interections As List(Of Geometry.Polyline.IntersectionData) = QH_curve_pe.IntersectionsData(QN_line_pe)
             If interections.Count = 0 Then
                 If Not QH_curve_pe.Vertexes.Any Then
                     CrossSectionIndex = CrossSectionPoint.Undefined
@@ -973,8 +973,8 @@ Namespace Elements
                     Dim pointToAdd As New Geometry.Point(intersectionPoint.X, intersectionPoint.Y)
                     For i = 1 To Me.ElectricHeaterSteps
                         previousPower = i * Me.ElectricHeaterkW
-                        Dim newQH_curve_pe As New Polyline
-                        Dim beforeReshapePointPowerPolyline As New Polyline
+                        Dim newQH_curve_pe As New Geometry.Polyline
+                        Dim beforeReshapePointPowerPolyline As New Geometry.Polyline
                         For Each Vertex In QH_curve_pe.Vertexes
                             ' Vertices at or left of the current crossing go into the dashed
                             ' curve, and vertices to its right go into the continuous one. A
@@ -1040,7 +1040,7 @@ Namespace Elements
 
             Return qnLine_pe
         End Function
-        Public Function GetModelNominalHeatingCapacityPolyline() As Polyline
+        Public Function GetModelNominalHeatingCapacityPolyline() As Geometry.Polyline
             ' determine capacity corresponding to Two
             Dim QH1 As Double
             ' The Select ranges are inclusive. Two values they do not cover, such as negative ones
@@ -1060,7 +1060,7 @@ Namespace Elements
                     If QH1 = 0 Then QH1 = Me.Model.QH_40_45
             End Select
 
-            Dim poly As New Polyline
+            Dim poly As New Geometry.Polyline
 
             poly.Vertexes.Add(New Geometry.Vertex(New Geometry.Point(Graph_Ta_min, QH1), 0.0))
             poly.Vertexes.Add(New Geometry.Vertex(New Geometry.Point(Graph_Ta_max, QH1), 0.0))

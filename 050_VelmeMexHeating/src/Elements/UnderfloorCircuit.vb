@@ -85,7 +85,7 @@ Namespace Elements
         ''' Used to create a new object programmatically of this type.
         ''' </summary>
         Public Sub New(ByVal name As String, ByVal pipeRoute As PipeRoute, ByVal system As Libraries.FloorHeatingSystem,
-                         ByVal pLine As Polyline, ByVal va As Double, ByVal pipesPattern As UnderfloorCircuit.PipesPattern,
+                         ByVal pLine As Geometry.Polyline, ByVal va As Double, ByVal pipesPattern As UnderfloorCircuit.PipesPattern,
                          ByVal room As Room, ByVal floor As Floor, ByVal elevation As Double)
             Me.Name = name
             ' The route is set first because Project comes from PipeRoute, and UpdateGeometry,
@@ -1745,7 +1745,7 @@ Namespace Elements
         ''' <summary>
         ''' Get or sets the Perimeter Polyline
         ''' </summary>
-        Public Property PerimeterPolyline() As Polyline
+        Public Property PerimeterPolyline() As Geometry.Polyline
             Get
                 ' In freehand mode the computed outline is returned. It is cached on first read
                 ' and refreshed only in UpdateGeometry. The setter always writes the Auto outline
@@ -1754,24 +1754,24 @@ Namespace Elements
                     Return _PerimeterPolyline
                 Else
                     If _CalculatedPerimPline Is Nothing Then _CalculatedPerimPline = CalculateFreeHandPerimeterPolyline()
-                    Return DirectCast(_CalculatedPerimPline, Polyline)
+                    Return DirectCast(_CalculatedPerimPline, Geometry.Polyline)
                 End If
             End Get
-            Set(ByVal value As Polyline)
+            Set(ByVal value As Geometry.Polyline)
                 _PerimeterPolyline = value
             End Set
         End Property
-        Private _PerimeterPolyline As New Polyline
+        Private _PerimeterPolyline As New Geometry.Polyline
 
         ''' <summary>
         ''' Get or sets the Polyline that represents the UnderFloorCircuit with the connection pipes.
         ''' </summary>
-        Public Property CircuitPolyline() As Polyline
+        Public Property CircuitPolyline() As Geometry.Polyline
             Get
                 If PipeDefinition = PipeLineDefinitions.Auto Then
                     ' In Auto mode a new polyline is assembled from the current supply and return
                     ' vertices on every read, so the setter has no effect in this mode.
-                    Dim temp As New Polyline
+                    Dim temp As New Geometry.Polyline
 
                     If SupplyPolyline IsNot Nothing Then
                         For Each v As Vertex In SupplyPolyline.Vertexes
@@ -1781,7 +1781,7 @@ Namespace Elements
 
                     If ReturnPolyline IsNot Nothing Then
 
-                        Dim pL As Polyline
+                        Dim pL As Geometry.Polyline
                         ' Counter-flow and double serpentine return lines start at their
                         ' connection and run inward, so they are reversed to continue from the
                         ' supply's end at the centre. The single serpentine return already ends at
@@ -1803,20 +1803,20 @@ Namespace Elements
                     Return _CircuitPolyline
                 End If
             End Get
-            Set(ByVal value As Polyline)
+            Set(ByVal value As Geometry.Polyline)
                 _CircuitPolyline = value
             End Set
         End Property
-        Private _CircuitPolyline As New Polyline
+        Private _CircuitPolyline As New Geometry.Polyline
 
-        Private ReadOnly _PerimeterOffsets As New List(Of Polyline)
+        Private ReadOnly _PerimeterOffsets As New List(Of Geometry.Polyline)
 
         ''' <summary>
         ''' Represents the supply pipe of an underfloor circuit.
         ''' </summary>
-        Public ReadOnly Property SupplyPolyline() As Polyline
+        Public ReadOnly Property SupplyPolyline() As Geometry.Polyline
             Get
-                Return DirectCast(_SupplyPolyline, Polyline)
+                Return DirectCast(_SupplyPolyline, Geometry.Polyline)
             End Get
         End Property
 
@@ -1849,9 +1849,9 @@ Namespace Elements
         ''' <summary>
         ''' Represents the return polyline for the underfloor circuit.
         ''' </summary>
-        Public ReadOnly Property ReturnPolyline() As Polyline
+        Public ReadOnly Property ReturnPolyline() As Geometry.Polyline
             Get
-                Return DirectCast(_ReturnPolyline, Polyline)
+                Return DirectCast(_ReturnPolyline, Geometry.Polyline)
             End Get
         End Property
 
@@ -1889,7 +1889,7 @@ Namespace Elements
 
 
         ' Represents the List of successive offset Polylines of the perimeter, from the outermost inwards.
-        Private ReadOnly Property PerimeterOffsets() As List(Of Polyline)
+        Private ReadOnly Property PerimeterOffsets() As List(Of Geometry.Polyline)
             Get
                 Return _PerimeterOffsets
             End Get
@@ -1930,7 +1930,7 @@ Namespace Elements
         ''' <summary>
         ''' Checks whether the current underfloor circuit overlaps with another element.
         ''' </summary>
-        Public Overrides Function Overlaps(ByVal other As Element) As Polyline
+        Public Overrides Function Overlaps(ByVal other As Element) As Geometry.Polyline
             Return Nothing
         End Function
 
@@ -1952,7 +1952,7 @@ Namespace Elements
                         ' PolylineSpecialOffset takes its input ByRef and may reassign it. With a
                         ' property argument, VB would write that reassignment back through the
                         ' PerimeterPolyline setter.
-                        Dim offset As Polyline = PolylineSpecialOffset(New Polyline(PerimeterPolyline), DIM_DX1)
+                        Dim offset As Geometry.Polyline = PolylineSpecialOffset(New Geometry.Polyline(PerimeterPolyline), DIM_DX1)
                         If offset Is Nothing Then Exit Sub
 
                         ' The split point for DecreaseOnly is the plain average of ring 0's
@@ -2088,8 +2088,8 @@ Namespace Elements
 
                     Case PipesPattern.SingleSerpentine
 
-                        Dim supplyPLine As Polyline = Nothing
-                        Dim returnPLine As Polyline = Nothing
+                        Dim supplyPLine As Geometry.Polyline = Nothing
+                        Dim returnPLine As Geometry.Polyline = Nothing
 
                         CreateSingleSerpentinePipes(Me, supplyPLine, returnPLine)
 
@@ -2105,8 +2105,8 @@ Namespace Elements
 
                     Case PipesPattern.DoubleSerpentine
 
-                        Dim supplyPLine As Polyline = Nothing
-                        Dim returnPLine As Polyline = Nothing
+                        Dim supplyPLine As Geometry.Polyline = Nothing
+                        Dim returnPLine As Geometry.Polyline = Nothing
 
                         CreateDoubleSerpentinePipes(Me, supplyPLine, returnPLine)
 
@@ -2169,7 +2169,7 @@ Namespace Elements
 
             Dim fromConnectionPort As Piping.Products.ConnectionPort = Nothing
             Dim toConnectionPort As Piping.Products.ConnectionPort = Nothing
-            Dim pLine As Polyline = CircuitPolyline
+            Dim pLine As Geometry.Polyline = CircuitPolyline
             Dim fromL As Line = pLine?.FirstSegment
             Dim toL As Line = pLine?.LastSegment
 
@@ -2216,26 +2216,26 @@ Namespace Elements
         ''' Offsets the circuit polyline outside to get the perimeter of a free hand circuit.
         ''' </summary>
         ''' <returns>A Polyline offset from the circuit Polyline to outside</returns>
-        Public Function CalculateFreeHandPerimeterPolyline() As Polyline
+        Public Function CalculateFreeHandPerimeterPolyline() As Geometry.Polyline
 
             Dim initialBox As New Box(CircuitPolyline)
             ' The pipe path's box is grown by VA before the vertices are filtered.
             initialBox.Expand(VA)
-            Dim PerimeterPls As Polyline = New Polyline(CircuitPolyline) With {.IsClosed = True}
+            Dim PerimeterPls As Geometry.Polyline = New Geometry.Polyline(CircuitPolyline) With {.IsClosed = True}
             ' The path is closed and offset outward by half a spacing, e.g. 0.075 for VA 0.15.
-            Dim offsets As List(Of Polyline) = PerimeterPls.GetOffsetOutside(VA / 2.0)
+            Dim offsets As List(Of Geometry.Polyline) = PerimeterPls.GetOffsetOutside(VA / 2.0)
 
             ' Take the offset that is outside with the largest area
             If offsets IsNot Nothing AndAlso offsets.Count > 0 Then
 
-                Dim offset As Polyline = offsets(0)
+                Dim offset As Geometry.Polyline = offsets(0)
 
                 For i As Integer = 1 To offsets.Count - 1
                     ' The offset with the largest area is kept.
                     If offsets(i).Area > offset.Area Then offset = offsets(i)
                 Next
                 'Keep the vertexes of the offset Polyline that are inside the initialBox
-                Dim outBox As New Polyline
+                Dim outBox As New Geometry.Polyline
                 For Each v As Vertex In offset.Vertexes
                     ' Offset vertices outside the grown box are dropped; the others keep their
                     ' order.
@@ -2293,7 +2293,7 @@ Namespace Elements
         ''' Calculates the layout of the given polyline pipes to connect Supply, Perimeter and Return Polylines
         ''' </summary>
         Private Shared Sub ConnectSupplyAndReturnPolylines(ByVal circuit As UnderfloorCircuit,
-        ByVal supplyPLine As Polyline, ByVal returnPLine As Polyline)
+        ByVal supplyPLine As Geometry.Polyline, ByVal returnPLine As Geometry.Polyline)
 
             Dim VA = circuit.VA
 
@@ -2354,7 +2354,7 @@ Namespace Elements
                         ' vertex is now endPointNorm. When it starts with the return pipe it is
                         ' returnPLine itself. The list is not empty here, because a return line
                         ' only exists with at least two rings.
-                        Dim pln1 As Polyline = circuit.PerimeterOffsets(0)
+                        Dim pln1 As Geometry.Polyline = circuit.PerimeterOffsets(0)
                         ' PerimeterOffsets is a List of Polylines which are offsets of the perimeter at VA distances
                         Dim p1 As Point = New Point(pln1.Vertexes(0))
                         Dim p2 As Point = New Point(pln1.Vertexes(1))
@@ -2411,9 +2411,9 @@ Namespace Elements
         ''' Calculate the supply or return-pipe-route for a counterFlow type based on the provided circuit and off-set polylines.
         ''' </summary>
         Private Shared Function GetCounterFlowPipe(ByVal circuit As UnderfloorCircuit,
-        ByVal offPlines As List(Of Polyline), ByVal kind As PipeType) As Polyline
+        ByVal offPlines As List(Of Geometry.Polyline), ByVal kind As PipeType) As Geometry.Polyline
 
-            Dim Plinerval As New Polyline
+            Dim Plinerval As New Geometry.Polyline
 
             Dim R As Integer = CInt(kind)
 
@@ -2429,7 +2429,7 @@ Namespace Elements
             Dim eCircuitTurnOverMode As CounterFlowTurnMode = circuit.CounterFlow_TURNOVER_MODE_INDEX
 
             If eCircuitTurnOverMode = CounterFlowTurnMode.Auto Then
-                Dim mOff As Polyline = offPlines(R)
+                Dim mOff As Geometry.Polyline = offPlines(R)
                 Dim rP1 As Point = mOff.Vertexes(0)
                 Dim rP2 As Point = mOff.Vertexes(1)
                 Dim rp3 As Point = mOff.Vertexes(2)
@@ -2471,7 +2471,7 @@ Namespace Elements
 
             Point1 = Nothing
             For i = R To n Step 2
-                Dim miOff As Polyline = offPlines(i)
+                Dim miOff As Geometry.Polyline = offPlines(i)
                 If i = R Then
                     ' Plinerval becomes the ring object itself, not a copy. Every vertex appended
                     ' below also lands in offPlines(R). PerimeterOffsets(0) and
@@ -2549,12 +2549,12 @@ Namespace Elements
         ''' <summary>
         ''' Calculate a Single Serpentine supply and return-pipe-route
         ''' </summary>
-        Private Shared Sub CreateSingleSerpentinePipes(ByVal circuit As UnderfloorCircuit, ByRef supplyPLine As Polyline, ByRef returnPLine As Polyline)
+        Private Shared Sub CreateSingleSerpentinePipes(ByVal circuit As UnderfloorCircuit, ByRef supplyPLine As Geometry.Polyline, ByRef returnPLine As Geometry.Polyline)
 
             ' Both outputs are created empty before any early exit, so a failed layout yields
             ' empty lines rather than Nothing.
-            supplyPLine = New Polyline()
-            returnPLine = New Polyline()
+            supplyPLine = New Geometry.Polyline()
+            returnPLine = New Geometry.Polyline()
 
             Dim pL As New List(Of Point)
             Dim VA As Double = circuit.VA
@@ -2578,9 +2578,9 @@ Namespace Elements
             ' is replaced by that simplified outline. Perimeter_pLine on the next call is also
             ' ByRef and can likewise come back replaced, so iSNum and the sweep below work on the
             ' possibly simplified ring.
-            Dim Perimeter_pLine As Polyline = PolylineSpecialOffset(circuit.PerimeterPolyline, DIM_DX1, , myText) 'Offset PerimeterPolyline by DIM_DX1 
+            Dim Perimeter_pLine As Geometry.Polyline = PolylineSpecialOffset(circuit.PerimeterPolyline, DIM_DX1, , myText) 'Offset PerimeterPolyline by DIM_DX1 
             If Perimeter_pLine Is Nothing OrElse Perimeter_pLine.Vertexes.Count = 0 Then Exit Sub
-            Dim Perimeter_pLine_dx3 As Polyline = PolylineSpecialOffset(Perimeter_pLine, DIM_DX3, , myText) 'Offset Perimeter_pLine by DIM_DX3 
+            Dim Perimeter_pLine_dx3 As Geometry.Polyline = PolylineSpecialOffset(Perimeter_pLine, DIM_DX3, , myText) 'Offset Perimeter_pLine by DIM_DX3 
             If Perimeter_pLine_dx3 Is Nothing OrElse Perimeter_pLine_dx3.Vertexes.Count = 0 Then Exit Sub
 
             ' This is the number of runs: parallel sweep lines spaced VA apart, starting from the
@@ -2778,11 +2778,11 @@ Namespace Elements
         ''' <summary>
         ''' Calculate a Double Serpentine supply and return-pipe-route
         ''' </summary>
-        Private Shared Sub CreateDoubleSerpentinePipes(ByVal circuit As UnderfloorCircuit, ByRef supplyPLine As Polyline, ByRef returnPLine As Polyline)
+        Private Shared Sub CreateDoubleSerpentinePipes(ByVal circuit As UnderfloorCircuit, ByRef supplyPLine As Geometry.Polyline, ByRef returnPLine As Geometry.Polyline)
 
             ' supplyPLine is only assigned at the very end. On either early exit the caller
             ' receives Nothing for the supply and an empty return line.
-            returnPLine = New Polyline()
+            returnPLine = New Geometry.Polyline()
 
             Dim pL As New List(Of Point)
             Dim VA As Double = circuit.VA
@@ -2801,9 +2801,9 @@ Namespace Elements
             ' As in the single serpentine, the ByRef parameter writes back through the
             ' PerimeterPolyline setter, and Perimeter_pLine on the next line may come back as a
             ' simplified ring.
-            Dim Perimeter_pLine As Polyline = PolylineSpecialOffset(circuit.PerimeterPolyline, DIM_DX1, , myText) 'Offset PerimeterPolyline by DIM_DX1 
+            Dim Perimeter_pLine As Geometry.Polyline = PolylineSpecialOffset(circuit.PerimeterPolyline, DIM_DX1, , myText) 'Offset PerimeterPolyline by DIM_DX1 
             If Perimeter_pLine Is Nothing OrElse Perimeter_pLine.Vertexes.Count = 0 Then Exit Sub
-            Dim Perimeter_pLine_dx3 As Polyline = PolylineSpecialOffset(Perimeter_pLine, DIM_DX3, , myText) 'Offset Perimeter_pLine by DIM_DX3 
+            Dim Perimeter_pLine_dx3 As Geometry.Polyline = PolylineSpecialOffset(Perimeter_pLine, DIM_DX3, , myText) 'Offset Perimeter_pLine by DIM_DX3 
             If Perimeter_pLine_dx3 Is Nothing OrElse Perimeter_pLine_dx3.Vertexes.Count = 0 Then Exit Sub
 
             Dim iSNum As Integer = HowManyTimesParallelIntersectsPolyline(Perimeter_pLine, VA)
@@ -2976,12 +2976,12 @@ Namespace Elements
             End If
 
             ' The supply line is left open.
-            supplyPLine = New Polyline(pL, False)
+            supplyPLine = New Geometry.Polyline(pL, False)
 
         End Sub
 
-        Private Shared Function PolylineSpecialOffset(ByRef Polyline As Polyline, ByVal d_Offset As Double,
-                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Polyline
+        Private Shared Function PolylineSpecialOffset(ByRef Polyline As Geometry.Polyline, ByVal d_Offset As Double,
+                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Geometry.Polyline
 
             ' Δεν μπορούν να υπάρχουν μοναδικές κορυφές...
             If Polyline Is Nothing OrElse Polyline.Vertexes.Count = 0 Then Return Nothing
@@ -3035,7 +3035,7 @@ Namespace Elements
                                 myPLine.Add(Polyline.Vertexes(i))
                         End Select
                     Next
-                    Polyline = New Polyline(myPLine)
+                    Polyline = New Geometry.Polyline(myPLine)
                     dichotomusVertices = PolylineDichotomusVertexes(Polyline, 0.99 * d_Offset)
                 End If
             End If
@@ -3050,7 +3050,7 @@ Namespace Elements
 
             ' STEP 3
             dichotomusVertices = PolylineDichotomusVertexes(Polyline, 0.99 * d_Offset)
-            Dim offsetPolyline As New Polyline
+            Dim offsetPolyline As New Geometry.Polyline
             Dim dp1 As Point = Nothing
             Dim dp1c As Point = Nothing
 
@@ -3154,8 +3154,8 @@ Namespace Elements
 
         End Function
 
-        Private Shared Function Polyline_ReplaceTwoSequentialVertices_checking_dichotomus_intersection(ByRef Polyline As Polyline, ByVal d_Offset As Double,
-                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Polyline
+        Private Shared Function Polyline_ReplaceTwoSequentialVertices_checking_dichotomus_intersection(ByRef Polyline As Geometry.Polyline, ByVal d_Offset As Double,
+                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Geometry.Polyline
 
             ' Δεν μπορούν να υπάρχουν μοναδικές κορυφές...
             If Polyline Is Nothing OrElse Polyline.Vertexes.Count = 0 Then Return Nothing
@@ -3167,7 +3167,7 @@ Namespace Elements
             Dim dichotomusVertices As List(Of Point) = PolylineDichotomusVertexes(Polyline, 0.99 * d_Offset)
 
             Dim IP As Point = Nothing   ' Intersection point of perpendiculars of two sequential vertices
-            Dim OutPled As New Polyline
+            Dim OutPled As New Geometry.Polyline
             ' Only the first pair whose bisectors cross closer than the offset is replaced, by the
             ' crossing of the neighbouring edges or, failing that, past the shorter side. If none
             ' is found, the input is returned.
@@ -3247,8 +3247,8 @@ Namespace Elements
 
         End Function
 
-        Private Shared Function ReplaceTwoSequentialVertices_with_dichotomus_outside_polyline(ByRef Polyline As Polyline, ByVal d_Offset As Double,
-                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Polyline
+        Private Shared Function ReplaceTwoSequentialVertices_with_dichotomus_outside_polyline(ByRef Polyline As Geometry.Polyline, ByVal d_Offset As Double,
+                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Geometry.Polyline
 
             ' Δεν μπορούν να υπάρχουν μοναδικές κορυφές...
             If Polyline Is Nothing OrElse Polyline.Vertexes.Count = 0 Then Return Nothing
@@ -3259,7 +3259,7 @@ Namespace Elements
             ' STEP 1 Calculate Dichotomus Vertices
             Dim dichotomusVertices As List(Of Point) = PolylineDichotomusVertexes(Polyline, 0.99 * d_Offset)
 
-            Dim OutPled As New Polyline
+            Dim OutPled As New Geometry.Polyline
             If Polyline.Vertexes.Count >= 5 Then
                 For i As Integer = 0 To Polyline.Vertexes.Count - 1
                     ' Index of Current Vertex
@@ -3300,8 +3300,8 @@ Namespace Elements
 
         End Function
 
-        Private Shared Function Polyline_RejectTwoSequentialVertices_checking_sharpness(ByVal Polyline As Polyline, ByVal Radius As Double,
-                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Polyline
+        Private Shared Function Polyline_RejectTwoSequentialVertices_checking_sharpness(ByVal Polyline As Geometry.Polyline, ByVal Radius As Double,
+                Optional ByVal lDebuggingmode As Boolean = False, Optional ByRef myText As String = "") As Geometry.Polyline
 
             ' SAFFETY CONDITIONS
             ' -----------------------------------------------------
@@ -3313,7 +3313,7 @@ Namespace Elements
             If Polyline.Vertexes.Count < 6 Then Return Polyline
 
             Dim IP As Point = Nothing   ' Intersection point of perpendiculars of two sequential vertices
-            Dim OutPled As New Polyline
+            Dim OutPled As New Geometry.Polyline
             For i As Integer = 0 To Polyline.Vertexes.Count - 1
                 ' Εξάλειψη κορυφών σε αιχμηρά σημεία
                 ' Εξέταζω πρώτα δύο σημεία
@@ -3380,7 +3380,7 @@ Namespace Elements
 
         End Function
 
-        Private Shared Function PolylineDichotomusVertexes(ByVal Polyline As Polyline, ByVal d_Offset As Double) As List(Of Point)
+        Private Shared Function PolylineDichotomusVertexes(ByVal Polyline As Geometry.Polyline, ByVal d_Offset As Double) As List(Of Point)
 
             Dim dichotomusVertices As New List(Of Point)
             If Polyline Is Nothing OrElse Polyline.Vertexes.Count = 0 Then Return Nothing
@@ -3432,7 +3432,7 @@ Namespace Elements
         End Function
 
 
-        Private Shared Function HowManyTimesParallelIntersectsPolyline(ByVal Polyline As Polyline, ByVal d1 As Double) As Integer
+        Private Shared Function HowManyTimesParallelIntersectsPolyline(ByVal Polyline As Geometry.Polyline, ByVal d1 As Double) As Integer
 
             ' SAFFETY CONDITIONS
             ' -----------------------------------------------------
@@ -3517,7 +3517,7 @@ Namespace Elements
 
         End Sub
 
-        Public Shared Function IntersectionLineWithPolyline(ByVal p1 As Point, ByVal p2 As Point, ByVal aVertices As Polyline, ByRef p3 As Point, ByRef p4 As Point, Optional ByRef i3 As Integer = -1, Optional ByRef i4 As Integer = -1) As Boolean
+        Public Shared Function IntersectionLineWithPolyline(ByVal p1 As Point, ByVal p2 As Point, ByVal aVertices As Geometry.Polyline, ByRef p3 As Point, ByRef p4 As Point, Optional ByRef i3 As Integer = -1, Optional ByRef i4 As Integer = -1) As Boolean
 
             Dim lP2 As Point, lP1 As Point
             Dim IP As Point = Nothing
@@ -3631,9 +3631,9 @@ Namespace Elements
             Dim figures As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             If LegendBoundingBox.IsPointInside(mouseDownPoint, 0) Then
-                figures.Add(LegendBoundingBox.ToPolyline.ToVdPolyline(document, color, VectorDraw.Professional.Constants.VdConstLineWeight.VD_LW_0, Polyline.ClosedFlagArgument.Closed))
+                figures.Add(LegendBoundingBox.ToPolyline.ToVdPolyline(document, color, VectorDraw.Professional.Constants.VdConstLineWeight.VD_LW_0, Geometry.Polyline.ClosedFlagArgument.Closed))
             Else
-                figures.Add(PerimeterPolyline.ToVdPolyline(document, color, VectorDraw.Professional.Constants.VdConstLineWeight.VD_LW_0, Polyline.ClosedFlagArgument.Closed))
+                figures.Add(PerimeterPolyline.ToVdPolyline(document, color, VectorDraw.Professional.Constants.VdConstLineWeight.VD_LW_0, Geometry.Polyline.ClosedFlagArgument.Closed))
             End If
 
             Return figures
@@ -3676,7 +3676,7 @@ Namespace Elements
             Return cpoints.First().RefPointA
         End Function
 
-        Public Shared Function GetAllPossibleInputClickPoints(polyline As Polyline) As IEnumerable(Of Point)
+        Public Shared Function GetAllPossibleInputClickPoints(polyline As Geometry.Polyline) As IEnumerable(Of Point)
             Dim res As New List(Of Point)
             For Each seg As Line In polyline.LineSegments
                 ' For each segment, an end of a unit perpendicular at the midpoint is chosen, and

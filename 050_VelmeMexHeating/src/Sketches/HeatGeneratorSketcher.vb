@@ -177,9 +177,9 @@ Namespace Sketches
                                                     ByVal hGen As HeatGenerator) As List(Of VectorDraw.Professional.vdFigures.vdPolyline)
             Dim figs As New List(Of VectorDraw.Professional.vdFigures.vdPolyline)
             ' All three boxes are drawn in red, even when the legend is hidden.
-            figs.Add(hGen.ElementBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
-            figs.Add(hGen.LegendBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
-            figs.Add(hGen.BoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
+            figs.Add(hGen.ElementBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
+            figs.Add(hGen.LegendBoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
+            figs.Add(hGen.BoundingBox.ToPolyline().ToVdPolyline(Document, System.Drawing.Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
             Return figs
         End Function
 

@@ -402,7 +402,7 @@ Namespace Sketches
             ' Circle and triangle always go on the H_SUPPLY layer, and the texts on TEXT, whatever
             ' sLayer holds.
             figures.Add(Document.CreateCircle(False, -2, 0, "H_SUPPLY", p0, R))
-            figures.Add(Document.CreatePline(False, -2, 0, "H_SUPPLY", {p1, p2, p3}, Polyline.ClosedFlagArgument.Closed, True, System.Drawing.Color.Red, Drawings.Constants.LineTypes.SOLID, 1, ""))
+            figures.Add(Document.CreatePline(False, -2, 0, "H_SUPPLY", {p1, p2, p3}, Geometry.Polyline.ClosedFlagArgument.Closed, True, System.Drawing.Color.Red, Drawings.Constants.LineTypes.SOLID, 1, ""))
             figures.Add(Document.CreateText(False, text2, p0.Polar(Math.PI / 2, R + 2), 2, 0, -2, VectorDraw.Professional.Constants.VdConstHorJust.VdTextAlignCENTER, VectorDraw.Professional.Constants.VdConstVerJust.VdTextAlignTOP, "TEXT", 0))
             figures.Add(Document.CreateText(False, text1, p0.Polar(Math.PI / 2, R + 5), 2, 0, -2, VectorDraw.Professional.Constants.VdConstHorJust.VdTextAlignCENTER, VectorDraw.Professional.Constants.VdConstVerJust.VdTextAlignTOP, "TEXT", 0))
 

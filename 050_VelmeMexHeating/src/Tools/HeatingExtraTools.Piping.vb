@@ -154,7 +154,7 @@ Namespace Tools
           changes.Add(New UndoableChange(circuit, "PipeDefinition", Heating.Elements.UnderfloorCircuit.PipeLineDefinitions.FreeHand, circuit.PipeDefinition))
 
           If circuit.SupplyPolyline IsNot Nothing AndAlso circuit.ReturnPolyline IsNot Nothing Then
-            Dim poly As Polyline = circuit.CircuitPolyline
+            Dim poly As Geometry.Polyline = circuit.CircuitPolyline
             changes.Add(New UndoableChange(circuit, "CircuitPolyline", poly, circuit.CircuitPolyline))
             changes(changes.Count - 1).ElementModified = circuit
           End If
@@ -176,7 +176,7 @@ Namespace Tools
             End If
             changes.Add(New UndoableChange(circuit, "CIRCUIT_STARTS_INDEX", loopStarts, circuit.CIRCUIT_STARTS_INDEX))
           Else
-            Dim newPoly As New Polyline(circuit.CircuitPolyline)
+            Dim newPoly As New Geometry.Polyline(circuit.CircuitPolyline)
             newPoly.Reverse()
             changes.Add(New UndoableChange(circuit, "CircuitPolyline", newPoly, circuit.CircuitPolyline))
           End If
@@ -199,7 +199,7 @@ Namespace Tools
           Dim changes As New List(Of UndoableChange)
           ' The perimeter is only changed for circuits with an Auto pipe definition.
           If circuit.PipeDefinition = Heating.Elements.UnderfloorCircuit.PipeLineDefinitions.Auto Then
-            Dim cnt As Polyline = New Polyline(circuit.PerimeterPolyline)
+            Dim cnt As Geometry.Polyline = New Geometry.Polyline(circuit.PerimeterPolyline)
             cnt.Reverse()
             changes.Add(New UndoableChange(circuit, "PerimeterPolyline", cnt, circuit.PerimeterPolyline))
           End If
@@ -218,7 +218,7 @@ Namespace Tools
           Dim changes As New List(Of UndoableChange)
           ' As with reversing sides, the reordered perimeter is only recorded for Auto circuits.
           If circuit.PipeDefinition = Heating.Elements.UnderfloorCircuit.PipeLineDefinitions.Auto Then
-            Dim cnt As Polyline = New Polyline(circuit.PerimeterPolyline)
+            Dim cnt As Geometry.Polyline = New Geometry.Polyline(circuit.PerimeterPolyline)
             cnt.ReorderVertices(1)
             changes.Add(New UndoableChange(circuit, "PerimeterPolyline", cnt, circuit.PerimeterPolyline))
           End If

@@ -39,7 +39,7 @@ Namespace Tools
             Return New Elements.PipeRoute(project, type, name, pipingSystem, pipes, sigma)
         End Function
 
-        Public Overrides Function CreateConnectionPipe(name As String, flowDirection As PipeRunningFluid, pLine As Polyline, fromElement As Element, toElement As Element, floor As Floor) As Piping.Elements.ConnectionPipe
+        Public Overrides Function CreateConnectionPipe(name As String, flowDirection As PipeRunningFluid, pLine As Geometry.Polyline, fromElement As Element, toElement As Element, floor As Floor) As Piping.Elements.ConnectionPipe
             Return New Elements.ConnectionPipe(name, pLine, fromElement, toElement, floor) With {.PipeFluid = flowDirection}
         End Function
 

@@ -1370,7 +1370,7 @@ Namespace Elements
         End Property
 
         '  The 2D representation of the Manifold
-        Public ReadOnly Property PolyLine() As Polyline
+        Public ReadOnly Property PolyLine() As Geometry.Polyline
             Get
                 ' This builds a rectangle that starts Depth/2 to the right of Point and runs Width
                 ' along the angle, so Point is the middle of one short edge. For example, at angle
@@ -1381,7 +1381,7 @@ Namespace Elements
                 Dim et As Point = el.Polar(tmpAlpha + Math.PI / 2, Depth)
                 Dim er As Point = et.Polar(tmpAlpha, Width)
                 Dim eb As Point = el.Polar(tmpAlpha, Width)
-                Dim tmp As New Polyline({el, et, er, eb})
+                Dim tmp As New Geometry.Polyline({el, et, er, eb})
                 tmp.IsClosed = True
                 Return tmp
             End Get
@@ -1399,7 +1399,7 @@ Namespace Elements
         End Function
 
         '  Check if the Manifold overlaps with other Element
-        Public Overrides Function Overlaps(ByVal other As Element) As Polyline
+        Public Overrides Function Overlaps(ByVal other As Element) As Geometry.Polyline
             Return Nothing
         End Function
 
@@ -1626,7 +1626,7 @@ Namespace Elements
             Dim L7 As Point = L6.Polar(Geometry.Angle.DToR(180), (DF - DFB) * 0.4).Polar(-Math.PI / 2, splitterLength * 0.2)
             Dim L8 As Point = L7.Polar(-Math.PI / 2, splitterLength * 0.3 + splitterLength * 0.2)
 
-            Dim pl As New Polyline({L1, L2, L3, L4, L5, L6, L7, L8})
+            Dim pl As New Geometry.Polyline({L1, L2, L3, L4, L5, L6, L7, L8})
             pl.IsClosed = True
 
             Dim alpha As Double = Geometry.Angle.DToR(Me.Angle)

@@ -1245,7 +1245,7 @@ finished:
             Return boxContains
         End Function
 
-        Public Overrides Function Overlaps(other As Element) As Polyline
+        Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
             Return Nothing
         End Function
 
@@ -1327,8 +1327,8 @@ finished:
 
             'Debug information
             If Me.Floor.Building.ViewSettings.DebugBoundingBoxes Then
-                Dim bBox As Polyline = Me.BoundingBox.ToPolyline
-                Dim bBox_DEBUG As vdPolyline = bBox.ToVdPolyline(document, Drawing.Color.Red, VdConstLineWeight.LW_0, Polyline.ClosedFlagArgument.Open, Nothing, False, "", Nothing)
+                Dim bBox As Geometry.Polyline = Me.BoundingBox.ToPolyline
+                Dim bBox_DEBUG As vdPolyline = bBox.ToVdPolyline(document, Drawing.Color.Red, VdConstLineWeight.LW_0, Geometry.Polyline.ClosedFlagArgument.Open, Nothing, False, "", Nothing)
                 bBox_DEBUG.Label = "099"
                 s.Figures.Add(bBox_DEBUG)
             End If
@@ -1368,8 +1368,8 @@ finished:
                 If connectionPoints.Count > 2 Then figures.Add(New Line(connectionPoint, insertionPoint, "").ToVdline(document, pColor, lineweight, Nothing, "", Nothing))
             Next
             If connectionPoints.Count = 2 Then
-                Dim p As New Polyline({connectionPoints(0), insertionPoint, connectionPoints(1)})
-                Dim centerArc As vdPolyline = p.ToVdPolyline(document, pColor, lineweight, Polyline.ClosedFlagArgument.Open, Nothing, False, "", Nothing)
+                Dim p As New Geometry.Polyline({connectionPoints(0), insertionPoint, connectionPoints(1)})
+                Dim centerArc As vdPolyline = p.ToVdPolyline(document, pColor, lineweight, Geometry.Polyline.ClosedFlagArgument.Open, Nothing, False, "", Nothing)
                 centerArc.FilletRadius(0.1)
                 figures.Add(centerArc)
             End If

@@ -173,7 +173,7 @@ Public Class PipeSketcher
             End If
         Next
         If connectionPoints.Count = 2 Then
-            Dim pl As New Polyline(New Point() {connectionPoints(0), insertionPoint, connectionPoints(1)})
+            Dim pl As New Geometry.Polyline(New Point() {connectionPoints(0), insertionPoint, connectionPoints(1)})
             Dim vdp As vdPolyline = pl.ToVdPolyline(doc, pColor, lineweight)
             vdp.FilletRadius(0.1)
             figs.Add(vdp)
@@ -192,7 +192,7 @@ Public Class PipeSketcher
             ' Geometry is refreshed before the bounding box is read, so the debug outline matches
             ' the current shape.
             fitting.UpdateGeometry()
-            Dim bBoxP As Polyline = fitting.BoundingBox.ToPolyline
+            Dim bBoxP As Geometry.Polyline = fitting.BoundingBox.ToPolyline
             Dim bBoxVdPl As vdPolyline = bBoxP.ToVdPolyline(doc, System.Drawing.Color.Red)
             bBoxVdPl.Label = "099"
             figs.Add(bBoxVdPl)
@@ -268,7 +268,7 @@ Public Class PipeSketcher
     Private Shared Function GetSelectedPipeExtraFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe) As IEnumerable(Of vdFigure)
         Dim figs As New List(Of vdFigure)
         If pipe.ActiveVertex >= 0 Then
-            Dim pl As Polyline = pipe.GetFinalPolyline2D()
+            Dim pl As Geometry.Polyline = pipe.GetFinalPolyline2D()
             Dim circle As vdCircle = New vdCircle(doc, CType(pl.Vertexes.Item(pipe.ActiveVertex), VelmeMex.Geometry.Point).TogPoint, 0.08) With {
                 .HatchProperties = New VectorDraw.Professional.vdObjects.vdHatchProperties(VdConstFill.VdFillModeSolid)
             }
@@ -284,7 +284,7 @@ Public Class PipeSketcher
             ' The selected pipe itself is drawn by the normal path, not repeated in magenta.
             If p Is pipe Then Continue For
             If Not p.HasVerticalSegment Then
-                Dim pl As Polyline = p.GetFinalPolyline2D()
+                Dim pl As Geometry.Polyline = p.GetFinalPolyline2D()
                 pl.IsClosed = False
                 figs.Add(pl.ToVdPolyline(doc, System.Drawing.Color.Magenta, VdConstLineWeight.LW_80))
             Else
@@ -304,7 +304,7 @@ Public Class PipeSketcher
     Private Shared Function GetPipeActiveFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As System.Drawing.Color, units As Global.VelmeMex.Units) As IEnumerable(Of vdFigure)
         Dim figs As New List(Of vdFigure)
 
-        Dim pLine As Polyline = pipe.GetFinalPolyline2D()
+        Dim pLine As Geometry.Polyline = pipe.GetFinalPolyline2D()
         Dim pipeVdPl As vdPolyline = pLine.ToVdPolyline(doc, pipeColor, VdConstLineWeight.LW_ByLayer)
         pipeVdPl.FilletRadius(pipe.FilletRadius)
         pipeVdPl.PenWidth = pipe.PenWidth
@@ -331,17 +331,17 @@ Public Class PipeSketcher
     Private Shared Function GetFlowTrianglesFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As System.Drawing.Color) As IEnumerable(Of vdFigure)
         ' Triangles sit 0.015 plus the pen width off the line, e.g. pen width 0.01 gives 0.025.
         Dim offset As Double = 0.015 + pipe.PenWidth
-        Dim pLine As Polyline = pipe.Polyline
+        Dim pLine As Geometry.Polyline = pipe.Polyline
         ' Segments of 0.1 or less get no flow triangle. This reads pipe.Polyline, not the final 2D
         ' polyline.
-        Dim segments As List(Of Polyline.PolySegment) = pLine.PolySegments.Where(Function(s) s.Length > 0.1).ToList
+        Dim segments As List(Of Geometry.Polyline.PolySegment) = pLine.PolySegments.Where(Function(s) s.Length > 0.1).ToList
         ' The Select runs lazily; figures are created when the caller enumerates the result.
         Return segments.Select(Function(ls) VelmeMex.Drawings.CommonSketches.GetFlowTriangleFigure(doc, ls, pipeColor, offset))
     End Function
 
     Private Shared Function GetPipeOtherFloorFigures(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal pipeColor As System.Drawing.Color, ByVal fillColor As System.Drawing.Color) As IEnumerable(Of vdFigure)
         Dim figs As New List(Of vdFigure)
-        Dim pipLine As New Polyline(pipe.Polyline)
+        Dim pipLine As New Geometry.Polyline(pipe.Polyline)
         ' Floor elevation is added so segment Z values can be compared with floor elevations in
         ' GetElevatedLineSegmentFigure.
         pipLine.AddZ(pipe.Floor.Elevation)
@@ -390,13 +390,13 @@ Public Class PipeSketcher
         End If
         If AnyOffset > 0 Then
             Dim DiaOuter As Double = flexpipe.d1U
-            Dim pLine As Polyline = flexpipe.GetFinalPolyline3D(True, True)
+            Dim pLine As Geometry.Polyline = flexpipe.GetFinalPolyline3D(True, True)
             Dim corrugationParameter_W As Double = 0.003 'corrugation width 3 mm
             Dim corrugationParameter_t As Double = 0.025 'means transition from DiaOuter + W to Diaouter (2.5 cm length)
             Dim lineSegment As VelmeMex.Geometry.Line = pLine.FirstSegment
             'We set the first vertex (beginning of the soft pipe) with a smallest offset distance X from the next vertex
             DirectCast(pLine.FirstVertex, VelmeMex.Geometry.Point).SetOffsetFrom(lineSegment.FromPoint, lineSegment, AnyOffset) 'New vertex has been set
-            Dim newpLine As New Polyline({lineSegment.FromPoint, pLine.FirstVertex})
+            Dim newpLine As New Geometry.Polyline({lineSegment.FromPoint, pLine.FirstVertex})
             'draw a segment of constant diameter OD
             figs.AddRange(GetPipe3DFigures(doc, newpLine, DiaOuter, 0, pPlainPipeColor, resolution))
             If AnyCorrugationThickness > 0 Then
@@ -413,7 +413,7 @@ Public Class PipeSketcher
             ' A negative offset moves the last vertex back along the last segment toward the pipe
             ' body.
             DirectCast(pLine.LastVertex, VelmeMex.Geometry.Point).SetOffsetFrom(lineSegment.ToPoint, lineSegment, -AnyOffset)
-            Dim newpLine2 As New Polyline({lineSegment.ToPoint, pLine.LastVertex})
+            Dim newpLine2 As New Geometry.Polyline({lineSegment.ToPoint, pLine.LastVertex})
             'draw a segment of constant diameter OD
             figs.AddRange(GetPipe3DFigures(doc, newpLine2, DiaOuter, 0, pPlainPipeColor, resolution))
             If AnyCorrugationThickness > 0 Then
@@ -430,7 +430,7 @@ Public Class PipeSketcher
     Public Shared Function GetPipe3DSketch(ByVal doc As vdDocument, ByVal pipe As ConnectionPipe, ByVal selected As Boolean, Optional ByVal accessoriesClearance As Double = Nothing, Optional ByVal resolution As Integer = 6) As Sketch
         Dim lst As New List(Of vdFigure)
         Dim IncludeOUTLINE_convexHull As Boolean = False
-        Dim pLine As Polyline = pipe.GetFinalPolyline3D
+        Dim pLine As Geometry.Polyline = pipe.GetFinalPolyline3D
         ' The fillet is converted from metres into the building length unit, so 0.1 m becomes 100
         ' in millimetres. The minimum hatch length 0.005 m is converted the same way.
         Dim fillet As Double = Global.VelmeMex.Units.UnitConverter.Convert(pipe.FilletRadius, Units.Length.meter, pipe.Floor.Building.LengthUnit)
@@ -521,12 +521,12 @@ Public Class PipeSketcher
     ''' Fillets the path, then sweeps a circle along each resulting segment as its own polyface. A
     ''' resolution of 0 returns the filleted polyline as a wire.
     ''' </summary>
-    Public Shared Function GetPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color, Optional ByVal CylinderResolution As Integer = 6, Optional ByVal MinFilletSegmentLength As Double = Nothing) As List(Of vdFigure)
+    Public Shared Function GetPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Geometry.Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color, Optional ByVal CylinderResolution As Integer = 6, Optional ByVal MinFilletSegmentLength As Double = Nothing) As List(Of vdFigure)
         Dim list As New List(Of vdFigure)
         Dim mitersList As New List(Of vdFigure)
-        Dim pp As Polyline = polyline.GetFilletedPolyline(FilletRadius, CylinderResolution, doc, mitersList, MinFilletSegmentLength)
+        Dim pp As Geometry.Polyline = polyline.GetFilletedPolyline(FilletRadius, CylinderResolution, doc, mitersList, MinFilletSegmentLength)
         If Not CylinderResolution = 0 Then
-            Dim pngon As Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0), CylinderResolution, PipeDiameter / 2)
+            Dim pngon As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0), CylinderResolution, PipeDiameter / 2)
             Dim circle As New vdCircle(doc, New VectorDraw.Geometry.gPoint(0, 0), PipeDiameter / 2)
             For Each pS As Geometry.Polyline.PolySegment In pp.PolySegments
                 Dim pf As New vdPolyface(doc)
@@ -562,7 +562,7 @@ Public Class PipeSketcher
     ''' Splits the path into level runs and vertical runs, sweeps the level runs, extrudes vertical
     ''' runs as n-gon prisms and puts a quarter-torus elbow at each level-to-vertical joint.
     ''' </summary>
-    Public Shared Function GetPipe3DFigures_OLD(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color,
+    Public Shared Function GetPipe3DFigures_OLD(ByVal doc As vdDocument, ByVal polyline As Geometry.Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color,
                                                 Optional ByVal NrOfFaces As Integer = 10, Optional ByVal Penwidth As Double = Nothing) As List(Of vdFigure)
         Dim list As New List(Of vdFigure)
         Dim segments As List(Of PipeSegment) = GetPipeSegments(polyline, FilletRadius)
@@ -621,7 +621,7 @@ Public Class PipeSketcher
                 End If
             ElseIf TypeOf s Is VerticalPipeSegment Then
                 Dim vs As VerticalPipeSegment = CType(s, VerticalPipeSegment)
-                Dim pngon As Polyline = Polyline.GetNGon(vs.Bottom, NrOfFaces, PipeDiameter / 2)
+                Dim pngon As Geometry.Polyline = Polyline.GetNGon(vs.Bottom, NrOfFaces, PipeDiameter / 2)
                 Dim lenght As Double = Math.Abs(vs.Top.Z - vs.Bottom.Z)
                 list.AddRange(VelmeMex.Drawings.CommonSketches.GetExtruded3DPolyline(doc, pngon, lenght, Color, VelmeMex.Drawings.CommonSketches.KapakiaStyles.Both, Nothing, Nothing, Nothing))
             End If
@@ -629,9 +629,9 @@ Public Class PipeSketcher
         Return list
     End Function
 
-    Private Shared Function GetSameZPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color,
+    Private Shared Function GetSameZPipe3DFigures(ByVal doc As vdDocument, ByVal polyline As Geometry.Polyline, ByVal PipeDiameter As Double, ByVal FilletRadius As Double, ByVal Color As System.Drawing.Color,
                                            Optional ByVal CylinderResolution As Integer = 10, Optional ByVal Penwidth As Double = Nothing) As vdFigure
-        Dim p1 As New Polyline(polyline)
+        Dim p1 As New Geometry.Polyline(polyline)
         ' Repeated vertexes are dropped before filleting.
         p1.RemoveSameVertexes()
         Dim vp As vdPolyline = p1.ToVdPolyline(doc)
@@ -648,7 +648,7 @@ Public Class PipeSketcher
             Dim pf As New vdPolyface
             pf.SetUnRegisterDocument(doc)
             pf.setDocumentDefaults()
-            Dim pngon As Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0), CylinderResolution, PipeDiameter / 2)
+            Dim pngon As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0), CylinderResolution, PipeDiameter / 2)
             Dim vpngon As vdPolyline = pngon.ToVdPolyline(doc)
             pf.Generate3dPathSection(vp, vpngon, New VectorDraw.Geometry.gPoint(0, 0), CylinderResolution, 1)
             pf.PenColor.SystemColor = Color
@@ -659,7 +659,7 @@ Public Class PipeSketcher
     Private Shared Function GetPipeAngleFitting_NotUsed(ByVal document As vdDocument, ByVal Radius As Double, ByVal PipeDiameter As Double, ByVal Color As System.Drawing.Color, ByVal type As FittingType,
                                                ByVal ConnectionPoint As Geometry.Point, ByVal ConnectionPointType As ConnectionPointTypes, ByVal Angle_z As Double, ByVal NrOfFaces As Integer) As List(Of vdFigure)
 
-        Dim CrossSectionPolyline As Polyline = Polyline.GetNGon(New Geometry.Point(-Radius, 0, 0), NrOfFaces, PipeDiameter / 2)
+        Dim CrossSectionPolyline As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(-Radius, 0, 0), NrOfFaces, PipeDiameter / 2)
         Dim circ As New vdCircle
         circ.SetUnRegisterDocument(document)
         circ.setDocumentDefaults()
@@ -836,8 +836,8 @@ Public Class PipeSketcher
     End Class
     Public Class HorizontalPipeSegment
         Inherits PipeSegment
-        Public Polyline As Polyline
-        Public Sub New(ByVal p As Polyline, Optional ByVal Prev As PipeSegment = Nothing, Optional ByVal Nex As PipeSegment = Nothing)
+        Public Polyline As Geometry.Polyline
+        Public Sub New(ByVal p As Geometry.Polyline, Optional ByVal Prev As PipeSegment = Nothing, Optional ByVal Nex As PipeSegment = Nothing)
             Me.Polyline = p
             Me.Previous = Prev
             Me.Next_ = Nex
@@ -882,7 +882,7 @@ Public Class PipeSketcher
     ''' change adds a vertical segment from the run's last vertex to the new vertex. A final run of
     ''' a single vertex adds nothing.
     ''' </summary>
-    Private Shared Function GetPipeSegments(ByVal p As Polyline, ByVal FilletRadius As Double) As List(Of PipeSegment)
+    Private Shared Function GetPipeSegments(ByVal p As Geometry.Polyline, ByVal FilletRadius As Double) As List(Of PipeSegment)
         Dim list As New List(Of PipeSegment)
         Dim vs As New List(Of Geometry.Vertex)
         For i As Integer = 0 To p.Vertexes.Count - 1
@@ -899,7 +899,7 @@ Public Class PipeSketcher
                         Dim vs2 As Geometry.Vertex = p.Vertexes(i)
                         list.Add(New VerticalPipeSegment(vs1, vs2))
                     ElseIf vs.Count > 1 Then
-                        Dim hseg As New HorizontalPipeSegment(New Polyline(vs))
+                        Dim hseg As New HorizontalPipeSegment(New Geometry.Polyline(vs))
                         list.Add(hseg)
                         Dim vs1 As Geometry.Vertex = vs.Item(vs.Count - 1)
                         Dim vs2 As Geometry.Vertex = p.Vertexes(i)
@@ -911,7 +911,7 @@ Public Class PipeSketcher
             End If
         Next
         If vs.Count > 1 Then
-            Dim hseg As New HorizontalPipeSegment(New Polyline(vs))
+            Dim hseg As New HorizontalPipeSegment(New Geometry.Polyline(vs))
             list.Add(hseg)
         End If
         For i As Integer = 0 To list.Count - 1
@@ -1014,7 +1014,7 @@ Public Class PipeSketcher
         Dim accessoriesCollection As IList(Of PipeAccessory)
         Dim PipeDirectionLine As Geometry.Line
         Dim StartPointConnectionFirstAccessory As Geometry.Point
-        Dim p As Polyline = pipe.GetFinalPolyline3D
+        Dim p As Geometry.Polyline = pipe.GetFinalPolyline3D
         Dim VerticesNumber As Integer = p.Vertexes.Count
         ' Without two vertexes there is no direction. A debug session throws; otherwise no figures
         ' are returned.
@@ -1110,7 +1110,7 @@ Public Class PipeSketcher
     ''' 0.10 fillet, in blue.
     ''' </summary>
     Private Shared Sub TestPipe(ByVal doc As vdDocument)
-        Dim p As New Polyline
+        Dim p As New Geometry.Polyline
         p.Vertexes.Add(New Geometry.Vertex(0.4, 0, 0))
         p.Vertexes.Add(New Geometry.Vertex(0.4, 0.4, 0))
         p.Vertexes.Add(New Geometry.Vertex(0.4, 0.4, 0.4))

@@ -88,10 +88,10 @@ Namespace Tools
 
                 Dim FromToPipe As ConnectionPipe = Nothing
                 If FromToElement.PipeFluid = PipeRunningFluid.HeatingWaterReturn Then
-                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Polyline(FromPoint, FromToFittingPoint), FromToOtherElement, FromToNewPipeFitting, project.Building.ActiveFloor)
+                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Geometry.Polyline(FromPoint, FromToFittingPoint), FromToOtherElement, FromToNewPipeFitting, project.Building.ActiveFloor)
                     FromToPipe.InletAccessories.AddRange(pFromToOutletAccessories)
                 Else
-                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Polyline(FromToFittingPoint, FromPoint), FromToNewPipeFitting, FromToOtherElement, project.Building.ActiveFloor)
+                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Geometry.Polyline(FromToFittingPoint, FromPoint), FromToNewPipeFitting, FromToOtherElement, project.Building.ActiveFloor)
                     FromToPipe.OutletAccessories.AddRange(pFromToOutletAccessories)
                 End If
                 FromToPipe.PipeRoute = FromToElement.PipeRoute
@@ -206,10 +206,10 @@ Namespace Tools
 
                 Dim FromToPipe As ConnectionPipe = Nothing
                 If FromToElement.PipeFluid = PipeRunningFluid.HeatingWaterReturn Then
-                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Polyline(FromPoint, FromToFittingPoint), FromToOtherElement, FromToNewPipeFitting, project.Building.ActiveFloor)
+                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Geometry.Polyline(FromPoint, FromToFittingPoint), FromToOtherElement, FromToNewPipeFitting, project.Building.ActiveFloor)
                     FromToPipe.InletAccessories.AddRange(pFromToOutletAccessories)
                 Else
-                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Polyline(FromToFittingPoint, FromPoint), FromToNewPipeFitting, FromToOtherElement, project.Building.ActiveFloor)
+                    FromToPipe = pipeTool.CreateConnectionPipe("P" & pipesCount, FromToElement.PipeFluid, New Geometry.Polyline(FromToFittingPoint, FromPoint), FromToNewPipeFitting, FromToOtherElement, project.Building.ActiveFloor)
                     FromToPipe.OutletAccessories.AddRange(pFromToOutletAccessories)
                 End If
                 FromToPipe.PipeRoute = FromToElement.PipeRoute
@@ -372,7 +372,7 @@ Namespace Tools
         Private Shared Function GetBulgeChangePreview(vd As vdFramedControl, DownPoint As aPoint, CurrentPoint As aPoint, Pipe As ConnectionPipe) As List(Of vdFigure)
             Dim vdFigures As New List(Of vdFigure)
 
-            Dim PolySegment As Polyline.PolySegment = CType(DownPoint.ExtraProperties, Polyline.PolySegment)
+            Dim PolySegment As Geometry.Polyline.PolySegment = CType(DownPoint.ExtraProperties, Geometry.Polyline.PolySegment)
             Dim Line As New Line(PolySegment.MidPoint, PolySegment.MidPoint.Polar(PolySegment.Angle + Math.PI / 2, 1), "")
             ' Lengthened so the cursor's projection can land far from the midpoint and still give
             ' a sagitta.
@@ -384,7 +384,7 @@ Namespace Tools
                 angle = CType(PolySegment.EndVertex, Point).GetAngle(projPoint) - PolySegment.Angle
                 TanSquare = Math.Round(Math.Tan(angle), 4)
             End If
-            Dim PipeToDraw As New Polyline
+            Dim PipeToDraw As New Geometry.Polyline
             PipeToDraw.IsClosed = True
             For Each Vertex In Pipe.Polyline.Vertexes
                 ' A segment's bulge is stored on its start vertex. Every vertex equal to
@@ -395,7 +395,7 @@ Namespace Tools
                     PipeToDraw.Vertexes.Add(New Vertex(Vertex))
                 End If
             Next
-            vdFigures.Add(PipeToDraw.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
+            vdFigures.Add(PipeToDraw.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Geometry.Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
             Return vdFigures
         End Function
         ''' <summary>
@@ -412,7 +412,7 @@ Namespace Tools
                 Dim Line As Line = CType(FromPoint.ExtraProperties, Line)
                 UndoChanges.AddRange(GetLineSegmentMoveChanges(FromPoint, ToPoint, Line, Pipe, True, offset, ""))
             ElseIf FromPoint.Type = aPoint.PointType.BulgeGrip Then
-                Dim PolySegment As Polyline.PolySegment = CType(FromPoint.ExtraProperties, Polyline.PolySegment)
+                Dim PolySegment As Geometry.Polyline.PolySegment = CType(FromPoint.ExtraProperties, Geometry.Polyline.PolySegment)
                 UndoChanges.AddRange(GetBulgeChanges(FromPoint, ToPoint, PolySegment, Pipe, offset))
             ElseIf FromPoint.Type = aPoint.PointType.TagText Then
                 UndoChanges.AddRange(GetTagMoveChanges(Pipe, ToPoint))
@@ -586,7 +586,7 @@ Namespace Tools
             Dim fuzz = Pipe.Floor.Building.DefaultValues.PointProximityThresholdPixels * vd.BaseControl.ActiveDocument.ActiveLayOut.PixelSize()
             Dim vdFigures As New List(Of vdFigure)
 
-            Dim PipeToDraw As New Polyline(Pipe.Polyline)
+            Dim PipeToDraw As New Geometry.Polyline(Pipe.Polyline)
             Dim index As Integer = 0
             For Each Vertex In PipeToDraw.Vertexes
                 If CType(DownPoint, Point).Equals3D(CType(Vertex, Point), 0.001) Then
@@ -610,7 +610,7 @@ Namespace Tools
                 End If
             Next
 
-            vdFigures.Add(PipeToDraw.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
+            vdFigures.Add(PipeToDraw.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Geometry.Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
             Return vdFigures
         End Function
         ''' <summary>
@@ -643,7 +643,7 @@ Namespace Tools
 
             CType(CurrentPoint, Point).Z = CType(DownPoint, Point).Z
             Dim mline = New Line(CType(DownPoint, Point), CType(CurrentPoint, Point), "")
-            Dim PipeToDraw As New Polyline
+            Dim PipeToDraw As New Geometry.Polyline
             PipeToDraw.IsClosed = False
 
             For Each Vertex In Pipe.Polyline.Vertexes
@@ -669,7 +669,7 @@ Namespace Tools
                 ElseIf TypeOf movedElement Is ConnectionPipe Then
                     Dim pipe2 As ConnectionPipe = CType(movedElement, ConnectionPipe)
 
-                    Dim pipePolyline As Polyline = New Polyline(pipe2.Polyline)
+                    Dim pipePolyline As Geometry.Polyline = New Geometry.Polyline(pipe2.Polyline)
                     If pipe2.HasVerticalSegment Then
 
                         pipePolyline = pipePolyline.GetDisplaced(mline)
@@ -681,9 +681,9 @@ Namespace Tools
                         ' vertex. The FromElement test skips the dragged pipe itself; the
                         ' ToElement test does not.
                         If pipe2 IsNot Pipe AndAlso CType(pipe2.FromElement, Architectural.Elements.Element).GetType.Name.Contains("Pump") Then
-                            figures.Add(pipePolyline.GetDisplaced(mline).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
+                            figures.Add(pipePolyline.GetDisplaced(mline).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Geometry.Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
                         ElseIf CType(pipe2.ToElement, Architectural.Elements.Element).GetType.Name.Contains("Pump") Then
-                            figures.Add(pipePolyline.GetDisplaced(mline).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
+                            figures.Add(pipePolyline.GetDisplaced(mline).ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Geometry.Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
                         Else
                             Dim closestDist As Double = CType(DownPoint, Point).Distance2D(pipePolyline.Vertexes(0))
                             Dim vClosest As Integer = 0
@@ -697,7 +697,7 @@ Namespace Tools
                             ' Only the vertex nearest the drag start follows moveline, as in
                             ' GetLineSegmentMoveChanges.
                             pipePolyline.Vertexes(vClosest) = New Vertex(CType(pipePolyline.Vertexes(vClosest), Point).GetDisplaced(mline), 0)
-                            figures.Add(pipePolyline.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
+                            figures.Add(pipePolyline.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Geometry.Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
                         End If
                     End If
 
@@ -709,7 +709,7 @@ Namespace Tools
             If Pipe.HasVerticalSegment Then
                 figures.AddRange(PipeSketcher.GetElevatedLineSegmentFigure(vd.BaseControl.ActiveDocument, LinToFig, Pipe.Floor, Color.Red, Color.LightGray, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, (Pipe.dTotalU / 2)))
             End If
-            figures.Add(PipeToDraw.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
+            figures.Add(PipeToDraw.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Red, VectorDraw.Professional.Constants.VdConstLineWeight.VdLnW_0, Geometry.Polyline.ClosedFlagArgument.FromPolyline, Nothing, False, "", Nothing))
             Return figures
         End Function
 
@@ -720,7 +720,7 @@ Namespace Tools
         ''' Same formula as GetBulgeChangePreview. Both must change together, or the applied arc
         ''' will differ from the one previewed.
         ''' </summary>
-        Public Shared Function GetBulgeChanges(FromPoint As aPoint, ToPoint As aPoint, PolySegment As Polyline.PolySegment, Pipe As ConnectionPipe, offset As Double) As List(Of UndoableChange)
+        Public Shared Function GetBulgeChanges(FromPoint As aPoint, ToPoint As aPoint, PolySegment As Geometry.Polyline.PolySegment, Pipe As ConnectionPipe, offset As Double) As List(Of UndoableChange)
             Dim UndoChanges As New List(Of UndoableChange)
             Dim Line As New Line(PolySegment.MidPoint, PolySegment.MidPoint.Polar(PolySegment.Angle + Math.PI / 2, 1), "")
             Line = Line.GetExtended(999)

@@ -573,14 +573,14 @@ Namespace Tools
             ' A single point draws nothing. Otherwise the dotted line is the clicked path, with
             ' red for pipe 0 and blue for pipe 1.
             If pts.Count = 1 Then Return figs
-            Dim pline As New Polyline
+            Dim pline As New Geometry.Polyline
             For Each pt As aPoint In pts
                 pline.Vertexes.Add(New Vertex(pt, 0))
             Next
             Dim l_ As vdPolyline = pline.ToVdPolyline(document, Color.Black)
             l_.LineType = document.LineTypes.FindName("DOT0")
             figs.Add(CType(l_, vdFigure))
-            Dim plines As List(Of Polyline) = GetDoublePlines(pts, _DPipesOrient, plineDistance, InvertZOrder)
+            Dim plines As List(Of Geometry.Polyline) = GetDoublePlines(pts, _DPipesOrient, plineDistance, InvertZOrder)
             If plines.Count = 2 Then
                 l_ = plines(0).ToVdPolyline(document, Color.Red)
                 l_.FilletRadius(0.05)
@@ -629,8 +629,8 @@ Namespace Tools
         ''' step indexes the pipes in drawing order.
         ''' </summary>
         Public Function GetDoublePlines(ByVal points As List(Of aPoint), pipesOrientation As DoublePipesOrientation,
-                                        plineDistance As Double, InvertZOrder As Boolean) As List(Of Polyline)
-            Dim ret As List(Of Polyline) = If(pipesOrientation = DoublePipesOrientation.Horizontal,
+                                        plineDistance As Double, InvertZOrder As Boolean) As List(Of Geometry.Polyline)
+            Dim ret As List(Of Geometry.Polyline) = If(pipesOrientation = DoublePipesOrientation.Horizontal,
                                               GetDoubleHorizontalPlines(points, plineDistance, True, True),
                                               GetDoubleVerticalPlines(points, plineDistance, InvertZOrder))
             ' Fewer than two paths means the geometry could not be built; they are returned
@@ -661,11 +661,11 @@ Namespace Tools
         End Function
         Public Function GetDoubleHorizontalPlines(ByVal points As List(Of aPoint), ByVal plineDistance As Double,
                                         Optional ByVal lCorrectDirections As Boolean = True,
-                                        Optional ByVal lCorrectVertices As Boolean = True) As List(Of Polyline)
-            Dim ret As New List(Of Polyline)
+                                        Optional ByVal lCorrectVertices As Boolean = True) As List(Of Geometry.Polyline)
+            Dim ret As New List(Of Geometry.Polyline)
             If points.Count <= 1 Then Return ret
             Dim fp As ConnectionPoint = points(0)
-            Dim pline As New Polyline
+            Dim pline As New Geometry.Polyline
             For Each pt As aPoint In points
                 pline.Vertexes.Add(New Vertex(pt, 0))
             Next
@@ -716,11 +716,11 @@ Namespace Tools
             Return ret
         End Function
         Public Function GetDoubleVerticalPlines(ByVal points As List(Of aPoint),
-                                ByVal plinesDistance As Double, ByVal invertZOrder As Boolean) As List(Of Polyline)
-            Dim ret As New List(Of Polyline)
+                                ByVal plinesDistance As Double, ByVal invertZOrder As Boolean) As List(Of Geometry.Polyline)
+            Dim ret As New List(Of Geometry.Polyline)
             If points.Count <= 1 Then Return ret
             Dim fp As ConnectionPoint = points(0)
-            Dim pline As New Polyline
+            Dim pline As New Geometry.Polyline
             For Each pt As aPoint In points
                 pline.Vertexes.Add(New Vertex(pt, 0))
             Next
@@ -732,13 +732,13 @@ Namespace Tools
             ' and pipe 2 at -0.02; when inverted, pipe 1 sits at -0.02.
             If invertZOrder Then plinesDistance = -plinesDistance
 
-            Dim pline1 As New Polyline(pline)
+            Dim pline1 As New Geometry.Polyline(pline)
             pline1.AddZ(plinesDistance / 2)
             If sp.IsDoublePipePoint Then pline1.Vertexes(0) = New Vertex(sp.RefPointA, 0)
             If ep.IsDoublePipePoint Then pline1.Vertexes(pline1.Vertexes.Count - 1) = New Vertex(ep.RefPointA, 0)
             ret.Add(pline1)
 
-            Dim pline2 As New Polyline(pline)
+            Dim pline2 As New Geometry.Polyline(pline)
             pline2.AddZ(-plinesDistance / 2)
             If sp.IsDoublePipePoint Then pline2.Vertexes(0) = New Vertex(sp.RefPointB, 0)
             If ep.IsDoublePipePoint Then pline2.Vertexes(pline2.Vertexes.Count - 1) = New Vertex(ep.RefPointB, 0)
@@ -752,7 +752,7 @@ Namespace Tools
         Protected Overridable Function ReverseDirection(ByVal points As List(Of aPoint)) As Boolean
             Return False
         End Function
-        Private Sub CorrectPlinesAngles(points As List(Of aPoint), plines As List(Of Polyline))
+        Private Sub CorrectPlinesAngles(points As List(Of aPoint), plines As List(Of Geometry.Polyline))
             Dim pts_count As Integer = points.Count
 
             ' The points were reversed by ReverseDirection if the first one is not the user's
@@ -837,7 +837,7 @@ Namespace Tools
         ''' the projection of its neighbouring vertex onto the first 2D segment of the matching
         ''' pipe. Red uses RefPointA's pipe and blue uses RefPointB's.
         ''' </summary>
-        Private Sub CorrectConnectionWithOtherPipes(points As List(Of aPoint), plines As List(Of Polyline))
+        Private Sub CorrectConnectionWithOtherPipes(points As List(Of aPoint), plines As List(Of Geometry.Polyline))
             Dim pts_count As Integer = points.Count
             If pts_count < 2 OrElse _Points.Count < 1 Then Return
 
@@ -876,7 +876,7 @@ Namespace Tools
         ''' are more than two points. Example: vector end at z 0.2, elevation 0.5, vertical spacing
         ''' 0.04 gives pipe 0 vertices at 0.2 then 0.52, and pipe 1 vertices at 0.2 then 0.48.
         ''' </summary>
-        Private Sub AddConnectionVectorsPoints(ByVal points As List(Of aPoint), plines As List(Of Polyline),
+        Private Sub AddConnectionVectorsPoints(ByVal points As List(Of aPoint), plines As List(Of Geometry.Polyline),
                                                ByVal pipesOrientation As DoublePipesOrientation,
                                                ByVal plineDistance As Double, ByVal InvertZOrder As Boolean)
             Dim curel = CurrentElevation()
@@ -953,7 +953,7 @@ Namespace Tools
         ''' height when its vector is vertical. The final vertex keeps its height at a double-pipe
         ''' port, unless that port is on a pipe with a vertical segment.
         ''' </summary>
-        Private Sub SetConstantElevation(ByVal points As List(Of aPoint), plines As List(Of Polyline))
+        Private Sub SetConstantElevation(ByVal points As List(Of aPoint), plines As List(Of Geometry.Polyline))
             If _Points.Count < 1 Then Return
 
             Dim start As ConnectionPoint = CType(points(0), ConnectionPoint)
@@ -1001,7 +1001,7 @@ Namespace Tools
         ''' rising riser moves 0.04 east and a falling one 0.04 west. Only inner segments are
         ''' examined, so port ends stay put, and the paths must have equal vertex counts.
         ''' </summary>
-        Private Sub CorrectVerticalPolylinesVertices(ByVal pline1 As Polyline, ByVal pline2 As Polyline, ByVal plinesDistance As Double)
+        Private Sub CorrectVerticalPolylinesVertices(ByVal pline1 As Geometry.Polyline, ByVal pline2 As Geometry.Polyline, ByVal plinesDistance As Double)
             If pline1.Vertexes.Count <> pline2.Vertexes.Count Then Exit Sub
             Dim lines1 As List(Of Line) = pline1.LineSegments
             Dim lines2 As List(Of Line) = pline2.LineSegments
@@ -1041,7 +1041,7 @@ Namespace Tools
                 Next
             Next
         End Sub
-        Private Sub AdjustConnectionSegments(ByVal points As List(Of aPoint), plines As List(Of Polyline))
+        Private Sub AdjustConnectionSegments(ByVal points As List(Of aPoint), plines As List(Of Geometry.Polyline))
             Dim pts_count As Integer = points.Count
             If pts_count < 3 Then Exit Sub
 
@@ -1156,7 +1156,7 @@ Namespace Tools
             pts_.Add(p)
 
             ' The click is tried on a copy and kept only if it yields both pipes.
-            Dim plines As List(Of Polyline) = GetDoublePlines(pts_, _DPipesOrient, PipesDistance, InvertZOrder)
+            Dim plines As List(Of Geometry.Polyline) = GetDoublePlines(pts_, _DPipesOrient, PipesDistance, InvertZOrder)
             If plines.Count = 2 Then
                 _Points.Add(p)
             End If
@@ -1560,7 +1560,7 @@ Namespace Tools
         ''' </summary>
         Private Sub AddDoublePipe()
             Dim points As New List(Of aPoint)(_Points)
-            Dim plines As List(Of Polyline) = GetDoublePlines(points, _DPipesOrient, PipesDistance, InvertZOrder)
+            Dim plines As List(Of Geometry.Polyline) = GetDoublePlines(points, _DPipesOrient, PipesDistance, InvertZOrder)
             If plines.Count <> 2 Then Exit Sub
             Dim fp As ConnectionPoint = CType(points(0), ConnectionPoint)
             Dim lp As ConnectionPoint = CType(points(points.Count - 1), ConnectionPoint)
@@ -1576,7 +1576,7 @@ Namespace Tools
         End Sub
 
         ' protected to be seen from children
-        Protected Overridable Function AddDoublePipe_DomainSpecific(ByVal fromElement As Element, ByVal toElement As Element, points As List(Of aPoint), plines As List(Of Polyline)) As Boolean
+        Protected Overridable Function AddDoublePipe_DomainSpecific(ByVal fromElement As Element, ByVal toElement As Element, points As List(Of aPoint), plines As List(Of Geometry.Polyline)) As Boolean
             Return False
         End Function
 
@@ -1586,7 +1586,7 @@ Namespace Tools
         ''' empty check, so a failed attempt also restarts. Riser changes are added only when
         ''' something else changed.
         ''' </summary>
-        Private Sub AddBranchPipes(ByVal points As List(Of aPoint), plines As List(Of Polyline))
+        Private Sub AddBranchPipes(ByVal points As List(Of aPoint), plines As List(Of Geometry.Polyline))
             Dim changes As New List(Of UndoableChange)
 
             If RigidPipe Then

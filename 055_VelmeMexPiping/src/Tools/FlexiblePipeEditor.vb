@@ -36,7 +36,7 @@ Namespace Tools
 		''' plines needs at least one polyline, and only the first two are used. The first and last
 		''' points are taken as ConnectionPoints and give the ends of both pipes.
 		''' </summary>
-		Friend Function GetAddFlexiblePipeChanges(points As List(Of aPoint), plines As List(Of Polyline)) As IEnumerable(Of UndoableChange)
+		Friend Function GetAddFlexiblePipeChanges(points As List(Of aPoint), plines As List(Of Geometry.Polyline)) As IEnumerable(Of UndoableChange)
 
 			Dim fromCPoint As ConnectionPoint = points(0)
 			Dim toCPoint As ConnectionPoint = points(points.Count - 1)
@@ -75,7 +75,7 @@ Namespace Tools
 		''' PointLists(k) gives the ends of the pipe along plines(k), so there must be at least as
 		''' many lists as plines. The first list is the red pipe and the rest are blue.
 		''' </summary>
-		Friend Function GetAddFlexiblePipeChanges(PointLists As List(Of List(Of ConnectionPoint)), plines As List(Of Polyline)) As IEnumerable(Of UndoableChange)
+		Friend Function GetAddFlexiblePipeChanges(PointLists As List(Of List(Of ConnectionPoint)), plines As List(Of Geometry.Polyline)) As IEnumerable(Of UndoableChange)
 
 			Dim fromElement As Element = PointLists.First.First.TopMostElement
 			Dim toElement As Element = PointLists.First.Last.TopMostElement

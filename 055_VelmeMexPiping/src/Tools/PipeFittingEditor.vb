@@ -45,7 +45,7 @@ Namespace Tools
           Figures.AddRange(PipeFitting.GetFigures(vd.BaseControl.ActiveDocument, p0, p1s, Color.Red, Fitting.ConnectionOffset2D))
         ElseIf TypeOf e Is ConnectionPipe Then
           Dim pipe As ConnectionPipe = DirectCast(e, ConnectionPipe)
-          Dim p As New Polyline(pipe.Polyline)
+          Dim p As New Geometry.Polyline(pipe.Polyline)
           If pipe.HasVerticalSegment Then
             p = p.GetDisplaced(l)
             Figures.AddRange(PipeSketcher.GetElevatedLineSegmentFigure(vd.BaseControl.ActiveDocument, pipe.Polyline.GetDisplaced(l).LineSegments(0), pipe.Floor, Color.Red, Color.LightGray, , pipe.dTotalU / 2))

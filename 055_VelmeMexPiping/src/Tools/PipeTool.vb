@@ -79,7 +79,7 @@ Namespace Tools
 
         Protected MustOverride Function ApplyExtraSnaps(point As Point) As IEnumerable(Of vdFigure)
         Public MustOverride Function CreatePipeRoute(Project As IProjectWithPiping, [Type] As PipeRoute.RouteTypes, Name As String, pipingSystem As PipingSystem, pipes As IList(Of ConnectionPipe), Optional sigma As Double = 5) As PipeRoute
-        Public MustOverride Function CreateConnectionPipe(name As String, flowDirection As PipeRunningFluid, pLine As Polyline, fromElement As Element, toElement As Element, floor As Floor) As ConnectionPipe
+        Public MustOverride Function CreateConnectionPipe(name As String, flowDirection As PipeRunningFluid, pLine As Geometry.Polyline, fromElement As Element, toElement As Element, floor As Floor) As ConnectionPipe
         Public MustOverride Function CreateConnectionPipe(name As String, flowDirection As PipeRunningFluid, fromPoint As Point, toPoint As Point, fromElement As Element, toElement As Element, floor As Floor) As ConnectionPipe
         Public MustOverride ReadOnly Property Domain As VelmeMex.Products.Domain
 

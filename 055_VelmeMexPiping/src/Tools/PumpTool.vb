@@ -361,14 +361,14 @@ Public MustInherit Class PumpTool : Implements ITool
         '
         '   Modify the pipe, move its connected points
         '
-        Dim InPipeClone As Polyline = New Polyline(InPipe.Polyline)
+        Dim InPipeClone As Geometry.Polyline = New Geometry.Polyline(InPipe.Polyline)
         ' Both pipe ends are displaced by the same vector as the pump (old point to new center).
         ' Pump.Point is still the old value here because these changes are only collected, not
         ' applied.
         CType(InPipeClone.Vertexes(InPipeClone.Vertexes.Count - 1), Point).Displace3D(New Line(Pump.Point, PumpCenter))
         ResultChanges.Add(New UndoableChange(InPipe, "Polyline", InPipeClone, InPipe.Polyline))
 
-        Dim OutPipeClone As Polyline = New Polyline(OutPipe.Polyline)
+        Dim OutPipeClone As Geometry.Polyline = New Geometry.Polyline(OutPipe.Polyline)
         CType(OutPipeClone.Vertexes(0), Point).Displace3D(New Line(Pump.Point, PumpCenter))
         ResultChanges.Add(New UndoableChange(OutPipe, "Polyline", OutPipeClone, OutPipe.Polyline))
 
@@ -787,7 +787,7 @@ Public MustInherit Class PumpTool : Implements ITool
         ' The new pipe runs from the pump outlet to the original pipe end and element.
         ' connectionPipe.ToPoint and ToElement are read before the recorded changes redirect them
         ' to the pump.
-        Dim row2 As ConnectionPipe = GetNewConnectionPipe(RowString2, New Polyline({PumpPointOutboundPipe, connectionPipe.ToPoint}), row, connectionPipe.ToElement, connectionPipe.Floor)
+        Dim row2 As ConnectionPipe = GetNewConnectionPipe(RowString2, New Geometry.Polyline({PumpPointOutboundPipe, connectionPipe.ToPoint}), row, connectionPipe.ToElement, connectionPipe.Floor)
         If Not row2.HasVerticalSegment() Then row2.Elevation = connectionPipe.Elevation
         row2.PipeRoute = connectionPipe.PipeRoute
         row2.PipeFluid = connectionPipe.PipeFluid
@@ -870,7 +870,7 @@ Public MustInherit Class PumpTool : Implements ITool
     ''' <summary>
     ''' Creates the pipe that carries the flow from the pump outlet to the original pipe end.
     ''' </summary>
-    Public MustOverride Function GetNewConnectionPipe(name As String, pLine As Polyline, fromElement As Element, toElement As Element, floor As Floor) As ConnectionPipe
+    Public MustOverride Function GetNewConnectionPipe(name As String, pLine As Geometry.Polyline, fromElement As Element, toElement As Element, floor As Floor) As ConnectionPipe
 End Class
 
 End Namespace

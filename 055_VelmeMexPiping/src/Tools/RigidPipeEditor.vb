@@ -34,7 +34,7 @@ Namespace Tools
 
 #End Region
 
-		Friend Function GetAddRigidPipeChanges(PointLists As List(Of List(Of ConnectionPoint)), plines As List(Of Polyline)) As IEnumerable(Of UndoableChange)
+		Friend Function GetAddRigidPipeChanges(PointLists As List(Of List(Of ConnectionPoint)), plines As List(Of Geometry.Polyline)) As IEnumerable(Of UndoableChange)
 
 			' The ends are read before the polylines may be reversed, and this overload never
 			' reverses the point lists.
@@ -74,13 +74,13 @@ Namespace Tools
 		''' <summary>
 		''' When the last point lies on a domestic flow pipe, every polyline is reversed.
 		''' </summary>
-		Private Sub OptionallyInvertForPlumbing(PointLists As List(Of List(Of ConnectionPoint)), plines As List(Of Polyline))
+		Private Sub OptionallyInvertForPlumbing(PointLists As List(Of List(Of ConnectionPoint)), plines As List(Of Geometry.Polyline))
 			If TypeOf PointLists.Last.Last.TopMostElement Is ConnectionPipe AndAlso DirectCast(PointLists.Last.Last.TopMostElement, ConnectionPipe).IsDomesticFlow Then
 				plines.ForEach(Sub(p) p.Reverse())
 			End If
 		End Sub
 
-		Friend Function GetAddRigidPipeChanges(points As List(Of aPoint), plines As List(Of Polyline)) As IEnumerable(Of UndoableChange)
+		Friend Function GetAddRigidPipeChanges(points As List(Of aPoint), plines As List(Of Geometry.Polyline)) As IEnumerable(Of UndoableChange)
 
 			Dim pipesCounter As Integer = building.CountElements(GetType(ConnectionPipe)) + 1
 			Dim pipeEndsCounter As Integer = building.CountElements(GetType(PipeFitting)) + 1
@@ -108,7 +108,7 @@ Namespace Tools
 
 		End Function
 
-		Private Sub OptionallyInvertForPlumbing(points As List(Of aPoint), plines As List(Of Polyline))
+		Private Sub OptionallyInvertForPlumbing(points As List(Of aPoint), plines As List(Of Geometry.Polyline))
 			If TypeOf points.Last.TopMostElement Is ConnectionPipe AndAlso DirectCast(points.Last.TopMostElement, ConnectionPipe).IsDomesticFlow Then
 				points.Reverse()
 				plines.ForEach(Sub(p) p.Reverse())
@@ -120,7 +120,7 @@ Namespace Tools
 		''' segment but the last. For example, 3 segments yield P5, P6 and P7 with F2 and F3 between
 		''' them. An empty polyline adds nothing.
 		''' </summary>
-		Friend Function CreateRigidPipeSegmentsAndFittings(pFrom As ConnectionPoint, pTo As ConnectionPoint, pline As Polyline,
+		Friend Function CreateRigidPipeSegmentsAndFittings(pFrom As ConnectionPoint, pTo As ConnectionPoint, pline As Geometry.Polyline,
 																					   pipeFluid As PipeRunningFluid, ByRef pipesCounter As Integer, ByRef fittingsCounter As Integer) As List(Of UndoableChange)
 
 			Dim pipeColor As Color = ConnectionPipe.GetColor(pipeFluid)
@@ -193,7 +193,7 @@ Namespace Tools
 		''' red run and any joins, for the pipe starting at the first vertex and the one ending at
 		''' the last vertex, within 0.001. The last match wins.
 		''' </summary>
-		Private Sub AddStopEndsAccessories(fromElement As Element, toElement As Element, pline As Polyline, changes As List(Of UndoableChange), ByRef fittingsCounter As Integer)
+		Private Sub AddStopEndsAccessories(fromElement As Element, toElement As Element, pline As Geometry.Polyline, changes As List(Of UndoableChange), ByRef fittingsCounter As Integer)
 			If fromElement IsNot Nothing AndAlso toElement IsNot Nothing Then Return
 			Dim pStart As ConnectionPipe = Nothing
 			Dim pEnd As ConnectionPipe = Nothing

@@ -11,7 +11,7 @@ Imports VdConstLineWeight = VectorDraw.Professional.Constants.VdConstLineWeight
 
 Namespace Tools.Beams
     Friend Class BeamPoint : Inherits Geometry.Point
-        Public Polyline As Polyline
+        Public Polyline As Geometry.Polyline
         Public SnappedWall As SnappedWall
         Public SnappedColumnsCouple As SnappedColumnsCouple
         Public ConstructionType As ConstructionType
@@ -90,7 +90,7 @@ Namespace Tools.Beams
         End Function
 
 
-        Public Function GetXedPolyline(document As vdDocument, polyline As Polyline) As IEnumerable(Of vdFigure)
+        Public Function GetXedPolyline(document As vdDocument, polyline As Geometry.Polyline) As IEnumerable(Of vdFigure)
             Dim figures As New List(Of vdFigure) From {polyline.ToVdPolyline(document, PenColor:=Color.Red, OverrideClosedflag:=Geometry.Polyline.ClosedFlagArgument.Closed)}
             ' The diagonals 0-2 and 1-3 draw an X, so the outline needs at least four vertexes.
             figures.Add(New Geometry.Line(polyline.Vertexes(0), polyline.Vertexes(2)).ToVdLine(document, Color.Red))

@@ -102,8 +102,8 @@ Friend Class BeamPointGetter
         Return sortedList.FirstOrDefault()
     End Function
 
-    Private Function GetPolyline() As Polyline
-        Dim beamPolyline As Polyline = Nothing
+    Private Function GetPolyline() As Geometry.Polyline
+        Dim beamPolyline As Geometry.Polyline = Nothing
         If point.SnappedWall IsNot Nothing Then
             beamPolyline = GetPolylineFromSnappedWall()
         ElseIf point.SnappedColumnsCouple IsNot Nothing Then
@@ -115,9 +115,9 @@ Friend Class BeamPointGetter
         Return beamPolyline
     End Function
 
-    Private Function GetPolylineFromSnappedWall() As Polyline
+    Private Function GetPolylineFromSnappedWall() As Geometry.Polyline
         Dim supportingLine As Line = point.SnappedWall.Wall.LeftRightLines.GetOrderedByDistance(point, 1, False).Last()
-        Return Polyline.GetRectangle(supportingLine, point, constructionType.Thickness)
+        Return Geometry.Polyline.GetRectangle(supportingLine, point, constructionType.Thickness)
     End Function
 
     Private Function GetOverlappingBeams() As IEnumerable(Of Beam)

@@ -65,7 +65,7 @@ Namespace Tools.Beams
         ''' </summary>
         ''' <param name="point">The point which the distance of the resulting beam polyline should minimize</param>
         ''' <param name="beamWidth">The width of the beam, as it will be drawn</param>
-        Friend Function GetBeamPolyline(point As Point, beamWidth As Double) As Polyline
+        Friend Function GetBeamPolyline(point As Point, beamWidth As Double) As Geometry.Polyline
             ' Only candidate rectangles that include the point are kept.
             Dim possibleBeams = Me.GetPossibleBeamPolylines(beamWidth).Where(Function(p) p.Includes(point))
             ' With zero or several matches, the candidate closest to the point is returned
@@ -77,14 +77,14 @@ Namespace Tools.Beams
             End If
         End Function
 
-        Friend Function GetPossibleBeamPolylines(beamWidth As Double) As IEnumerable(Of Polyline)
+        Friend Function GetPossibleBeamPolylines(beamWidth As Double) As IEnumerable(Of Geometry.Polyline)
             Dim facingSegments = Me.GetColumnFacingSegments
             ' Without a facing pair there are no candidates, and an empty list is returned rather
             ' than Nothing.
             If facingSegments.Any Then
                 Return Me.GetPossibleBeams(facingSegments, beamWidth)
             Else
-                Return New List(Of Polyline) 'empty list
+                Return New List(Of Geometry.Polyline) 'empty list
             End If
         End Function
 
@@ -129,16 +129,16 @@ Namespace Tools.Beams
             Return facingSegments
         End Function
 
-        Private Function GetPossibleBeams(facingSegments As IEnumerable(Of Line), beamWidth As Double) As IEnumerable(Of Polyline)
+        Private Function GetPossibleBeams(facingSegments As IEnumerable(Of Line), beamWidth As Double) As IEnumerable(Of Geometry.Polyline)
             ' The main candidate runs between the midpoints of the two overlaps and is widened
             ' counter-clockwise by beamWidth.
-            Dim fatBeam As Polyline = (New Line(facingSegments.First.MidPoint, facingSegments.Last.MidPoint)) _
+            Dim fatBeam As Geometry.Polyline = (New Line(facingSegments.First.MidPoint, facingSegments.Last.MidPoint)) _
                                     .Fatten(beamWidth, Line.FatteningDirection.Left)
             ' The two corner candidates span the From points and the To points of the overlaps.
             ' The second is turned by pi so it extends the opposite way.
-            Dim cutCorner As Polyline = Polyline.GetRectangle(New Line(facingSegments.First.FromPoint, facingSegments.Last.FromPoint), facingSegments.First.Angle, beamWidth)
-            Dim columnFacingCorner As Polyline = Polyline.GetRectangle(New Line(facingSegments.First.ToPoint, facingSegments.Last.ToPoint), facingSegments.First.Angle + Math.PI, beamWidth)
-            Return New List(Of Polyline) From
+            Dim cutCorner As Geometry.Polyline = Geometry.Polyline.GetRectangle(New Line(facingSegments.First.FromPoint, facingSegments.Last.FromPoint), facingSegments.First.Angle, beamWidth)
+            Dim columnFacingCorner As Geometry.Polyline = Geometry.Polyline.GetRectangle(New Line(facingSegments.First.ToPoint, facingSegments.Last.ToPoint), facingSegments.First.Angle + Math.PI, beamWidth)
+            Return New List(Of Geometry.Polyline) From
             {
                 fatBeam,
                 cutCorner,

@@ -92,7 +92,7 @@ Namespace Tools.Columns
 
 		End Function
 
-		Private Function GetXedPolyline(document As vdDocument, polyline As Polyline) As IEnumerable(Of vdFigure)
+		Private Function GetXedPolyline(document As vdDocument, polyline As Geometry.Polyline) As IEnumerable(Of vdFigure)
 
 			Dim figures As New List(Of vdFigure)
 			figures.Add(polyline.ToVdPolyline(document, Color.Red, Nothing, Polyline.ClosedFlagArgument.Closed, Nothing, False, "", Nothing))
@@ -167,7 +167,7 @@ Namespace Tools.Columns
 
 		End Function
 
-		Friend Function CreateColumn(building As Building, perimeter As Polyline) As Architectural.UndoCommands.ArchElementCommand
+		Friend Function CreateColumn(building As Building, perimeter As Geometry.Polyline) As Architectural.UndoCommands.ArchElementCommand
 
 			Dim labeler As New Architectural.Elements.Labeler(building)
 			Dim extraZ = GetExtraZ(perimeter, building)
@@ -183,7 +183,7 @@ Namespace Tools.Columns
 
 		End Function
 
-		Friend Function CreateColumnFromPerimeterPolyline(building As Building, perimeter As Polyline) As Architectural.UndoCommands.ArchElementCommand
+		Friend Function CreateColumnFromPerimeterPolyline(building As Building, perimeter As Geometry.Polyline) As Architectural.UndoCommands.ArchElementCommand
 
 			Dim command = CreateColumn(building, perimeter)
 			' Wall cuts are taken from walls overlapping the given perimeter, not from the snapped
@@ -193,7 +193,7 @@ Namespace Tools.Columns
 
 		End Function
 
-		Private Function GetTouchingWalls(perimeter As Polyline, building As Building) As IEnumerable(Of Wall)
+		Private Function GetTouchingWalls(perimeter As Geometry.Polyline, building As Building) As IEnumerable(Of Wall)
 
 			' A wall touches if a perimeter vertex lies on its outline (tolerance 1e-6) or a
 			' perimeter segment crosses it (tolerance 1e-4).
@@ -209,7 +209,7 @@ Namespace Tools.Columns
 		''' the floor elevation when no slab sits at the floor bottom, else the top of that slab.
 		''' Example: floor 3.00 + slab 0.00 + thickness 0.20 gives 3.20.
 		''' </summary>
-		Private Function GetExtraZ(polyline As Polyline, building As Building) As Double
+		Private Function GetExtraZ(polyline As Geometry.Polyline, building As Building) As Double
 
 			Dim discoverySettings As New DiscoverySettings
 			' A slab counts as "at the floor" only if its bottom lies within
@@ -253,7 +253,7 @@ Namespace Tools.Columns
 
 		End Function
 
-		Private Function ColumnPerimeterPolylineCutWallsExtraChanges(building As Building, perimeter As Polyline) As IEnumerable(Of UndoableChange)
+		Private Function ColumnPerimeterPolylineCutWallsExtraChanges(building As Building, perimeter As Geometry.Polyline) As IEnumerable(Of UndoableChange)
 
 			Dim overlappedWalls = From w In building.Elements.OfType(Of Wall) Where w.Floor = building.ActiveFloor Where w.GrossPolyline.Overlaps(perimeter)
 			' Each overlapped wall is wrapped with its exterior line as the snap line so cut lines
@@ -333,7 +333,7 @@ Namespace Tools.Columns
 
 #Region " Perimeter-Data "
 
-		Public Polyline As Polyline
+		Public Polyline As Geometry.Polyline
 
 #End Region
 

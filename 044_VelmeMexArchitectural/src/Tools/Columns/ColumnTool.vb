@@ -577,7 +577,7 @@ Public Class ColumnTool
         ' new outline.
         If _perimeterPoints.Any AndAlso (_perimeterPoints.First().Equals2D(fromP, 0.001)) Then 'can close
             Dim fromPoint As New ColumnPoint(fromP)
-            Dim command As ArchElementCommand = fromPoint.CreateColumnFromPerimeterPolyline(_Building, New Polyline(True, _perimeterPoints.ToArray()))
+            Dim command As ArchElementCommand = fromPoint.CreateColumnFromPerimeterPolyline(_Building, New Geometry.Polyline(True, _perimeterPoints.ToArray()))
             Dim cu As New ColumnUpdater(_Building)
             ' The new column is taken from the first change of the command, so this relies on the
             ' command holding at least one change. The column is updated before the command is
@@ -624,7 +624,7 @@ Public Class ColumnTool
         ' recorded points only the snap figures are drawn.
         Dim pts As IEnumerable(Of Point) = _perimeterPoints.Concat(New Point() {fromP})
         ' The outline is inserted at index 0 so it comes before the snap figures in the list.
-        If pts.Count > 1 Then figures.Insert(0, New Polyline(pts.ToArray()).ToVdPolyline(document))
+        If pts.Count > 1 Then figures.Insert(0, New Geometry.Polyline(pts.ToArray()).ToVdPolyline(document))
 
         Return New ActionDrawResult(New aPoint(fromP), figures).DrawnOn(action)
     End Function

@@ -26,7 +26,7 @@ Namespace Tools.Columns
       Me.SnapLine = snapLine
     End Sub
 
-    Friend Function AddCutLines(polyline As Polyline) As IEnumerable(Of Line)
+    Friend Function AddCutLines(polyline As Geometry.Polyline) As IEnumerable(Of Line)
       ' A column that encloses the whole wall gives no cut lines.
       If polyline.Encloses(Wall.GrossPolyline) Then Return New List(Of Line)
       Dim addedCutLines As New List(Of Line)
@@ -90,7 +90,7 @@ Namespace Tools.Columns
     ''' <param name="building"></param>
     ''' <param name="columnPolyline"></param>
     ''' <returns></returns>
-    Friend Function GetCutWallChanges(building As Building, columnPolyline As Polyline) As IEnumerable(Of UndoableChange)
+    Friend Function GetCutWallChanges(building As Building, columnPolyline As Geometry.Polyline) As IEnumerable(Of UndoableChange)
       If Not CutLines.Any Then Return New List(Of UndoableChange)
       ' CutInTwo takes no building parameter and reads this field. One cut line shortens the wall;
       ' more cut lines go to CutInTwo.
@@ -115,7 +115,7 @@ Namespace Tools.Columns
     ''' <summary>
     ''' Single throws unless there is exactly one cut line, as when called from Shorten.
     ''' </summary>
-    Public Function GetWallShortenPart(columnPolyline As Polyline) As WallShortenPart
+    Public Function GetWallShortenPart(columnPolyline As Geometry.Polyline) As WallShortenPart
       ''get the cutLine : first set the point of the cutline which lays
       ''on the walls left line.
       Dim cutLine = CutLines.Single
@@ -146,7 +146,7 @@ Namespace Tools.Columns
     ''' make the cutline appear shorter by the specified amount.
     ''' 
     ''' </summary>
-    Public Function Shorten(columnPolyline As Polyline) As IEnumerable(Of UndoableChange)
+    Public Function Shorten(columnPolyline As Geometry.Polyline) As IEnumerable(Of UndoableChange)
       ''Shorten a wall at one of the points of the column.
       ''the column cuts into a wall:
 

@@ -79,7 +79,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
             _currentModel = value
             ' With no paths, the current path is a new polyline that is not in Paths, so IndexOf
             ' gives -1 and the label reads "Path 0/0".
-            _currentPath = If(_currentModel.Paths.Count > 0, _currentModel.Paths(0), New Polyline)
+            _currentPath = If(_currentModel.Paths.Count > 0, _currentModel.Paths(0), New Geometry.Polyline)
             ' Every model assignment returns the panel to view mode whatever locked says.
             ' ButtonEditMode is the way back to edit mode.
             _locked = True
@@ -184,27 +184,27 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
     Private _units As Units
     Private _currentTable As UFHPlateTable
     Private _currentModel As UFHPlateModel
-    Private _currentPath As Polyline
+    Private _currentPath As Geometry.Polyline
 
     Private _ActiveTool As ToolEnum
     Private _ActiveFigure As vdFigure
     ''' <summary>
     ''' Maps each drawn figure to its path in Paths. It is rebuilt by each UpdateDrawing.
     ''' </summary>
-    Private _PathsDictionary As Dictionary(Of vdFigure, Polyline) = New Dictionary(Of vdFigure, Polyline)
+    Private _PathsDictionary As Dictionary(Of vdFigure, Geometry.Polyline) = New Dictionary(Of vdFigure, Geometry.Polyline)
     Private _SideEntrySnapPoints As List(Of VelmeMex.Geometry.Point) = New List(Of Geometry.Point)
     Private _TopBottomEntrySnapPoints As List(Of VelmeMex.Geometry.Point) = New List(Of Geometry.Point)
     Private _MouseDownPoint As VelmeMex.Geometry.Point
     ''' <summary>
     ''' The path instance held in Paths that is currently in edit.
     ''' </summary>
-    Private _GeneratingPolyline As Polyline
+    Private _GeneratingPolyline As Geometry.Polyline
     ''' <summary>
     ''' The separate polyline edited during a drag and previewed in red.
     ''' </summary>
-    Private _ActionDrawPolyline As Polyline
+    Private _ActionDrawPolyline As Geometry.Polyline
     Private _VertexInEdit As VelmeMex.Geometry.Vertex
-    Private _BulgeLineSegment As Polyline.PolySegment
+    Private _BulgeLineSegment As Geometry.Polyline.PolySegment
     ''' <summary>
     ''' Set during VDMouseUp so that VDMouseDown ignores clicks in between.
     ''' </summary>
@@ -303,7 +303,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                 SetActiveTool(ToolEnum.SelectElement)
             Case "createline"       'start new shape
                 SetActiveTool(ToolEnum.CreateLine)
-                _ActionDrawPolyline = New Polyline
+                _ActionDrawPolyline = New Geometry.Polyline
             Case "editline"
                 SetActiveTool(ToolEnum.EditLine)
                 'certain toolbar items are only active in Edit mode
@@ -344,15 +344,15 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                 LoadBackgroundFigures()
                 UpdateDrawing()
             Case "mirrorhorizontal"
-                Dim mirroredPolylines As List(Of Polyline) = New List(Of Polyline)
+                Dim mirroredPolylines As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
                 ' Answering Yes builds a new polyline from each path before the flip and adds them
                 ' to Paths afterwards.
                 If MsgBox("Do you want to apply mirror on cloned figures", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    For Each l As Polyline In _currentModel.Paths
-                        mirroredPolylines.Add(New Polyline(l))
+                    For Each l As Geometry.Polyline In _currentModel.Paths
+                        mirroredPolylines.Add(New Geometry.Polyline(l))
                     Next
                 End If
-                For Each pl As Polyline In _currentModel.Paths
+                For Each pl As Geometry.Polyline In _currentModel.Paths
                     For Each v As VelmeMex.Geometry.Vertex In pl.VertexesEditable
                         ' Negating Y mirrors across the X axis through the origin. A mirror
                         ' reverses the arc direction, so bulge signs flip too.
@@ -364,13 +364,13 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                 UpdateDrawing()
 
             Case "mirrorvertical"
-                Dim mirroredPolylines As List(Of Polyline) = New List(Of Polyline)
+                Dim mirroredPolylines As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
                 If MsgBox("Do you want to apply mirror on cloned figures", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    For Each l As Polyline In _currentModel.Paths
-                        mirroredPolylines.Add(New Polyline(l))
+                    For Each l As Geometry.Polyline In _currentModel.Paths
+                        mirroredPolylines.Add(New Geometry.Polyline(l))
                     Next
                 End If
-                For Each pl As Polyline In _currentModel.Paths
+                For Each pl As Geometry.Polyline In _currentModel.Paths
                     For Each v As VelmeMex.Geometry.Vertex In pl.VertexesEditable
                         ' Negating X mirrors across the Y axis, and bulge signs flip for the same
                         ' reason.
@@ -448,7 +448,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         ' With every snap off, the point is returned unchanged.
         If Not BulgeSnap AndAlso Not BoundarySnap AndAlso Not JunctionSnap Then Return newPoint
 
-        Dim border As Polyline = _currentModel.GetRectangle.ToPolyline
+        Dim border As Geometry.Polyline = _currentModel.GetRectangle.ToPolyline
         If BoundarySnap Then
             ' Boundary snap projects the point onto the plate outline when it is closer than
             ' SnapDistance.
@@ -496,7 +496,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                     newPoint = New Geometry.Point(newSnap)
                 ElseIf _BulgeLineSegment IsNot Nothing Then
                     If BulgeSnap Then
-                        Dim seg As Polyline.PolySegment = New Polyline.PolySegment(_BulgeLineSegment)
+                        Dim seg As Geometry.Polyline.PolySegment = New Geometry.Polyline.PolySegment(_BulgeLineSegment)
                         seg.StartVertex.Bulge = 0
                         If seg.MidPoint.Distance2D(pt) < SnapDistance Then newPoint = New Geometry.Point(seg.MidPoint)
                         ' 0.4142 is tan(22.5°), the bulge of a quarter arc, and 1 is tan(45°), a
@@ -542,7 +542,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim dist As Double = 999999
         Dim element As vdFigure = Nothing
 
-        For Each kvp As KeyValuePair(Of vdFigure, Polyline) In _PathsDictionary
+        For Each kvp As KeyValuePair(Of vdFigure, Geometry.Polyline) In _PathsDictionary
             Dim testPoint As VectorDraw.Geometry.gPoint = kvp.Key.getClosestPointTo(pt.TogPoint)
             If testPoint Is Nothing Then Continue For
             Dim d2D As Double = testPoint.Distance2D(pt.TogPoint)
@@ -615,7 +615,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
     End Sub
 
-    Private Sub EnterPolylineEditMode(line As Polyline)
+    Private Sub EnterPolylineEditMode(line As Geometry.Polyline)
         Dim fig As vdFigure = GetVdFigureFromPolyLine(line)
         If fig Is Nothing Then
             ResetTools()
@@ -633,7 +633,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
         ' Edits go into this separate polyline. _GeneratingPolyline stays the instance held in
         ' Paths until mouse-up commits the edit or ResetTools drops it.
-        _ActionDrawPolyline = New Polyline(_GeneratingPolyline)
+        _ActionDrawPolyline = New Geometry.Polyline(_GeneratingPolyline)
 
         Dim fig As vdPolyline = _GeneratingPolyline.ToVdPolyline(_doc.vdDoc, Color.LightGreen)
         ' The drawn figure is replaced by a light-green one and the dictionary is re-keyed to it,
@@ -649,19 +649,19 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
             AddGripFigure(ap)
         Next
 
-        For Each ps As Polyline.PolySegment In _GeneratingPolyline.PolySegments
+        For Each ps As Geometry.Polyline.PolySegment In _GeneratingPolyline.PolySegments
             Dim ap As New aPoint(ps.MidPoint)
             ap.Type = aPoint.PointType.PolylineEdgePoint
             ' The segment stored on the grip gives AddGripFigure the angle for orienting its arcs.
-            ap.ExtraProperties = New Polyline.PolySegment(New VelmeMex.Geometry.Vertex(ps.StartVertex), New VelmeMex.Geometry.Vertex(ps.EndVertex))
+            ap.ExtraProperties = New Geometry.Polyline.PolySegment(New VelmeMex.Geometry.Vertex(ps.StartVertex), New VelmeMex.Geometry.Vertex(ps.EndVertex))
             AddGripFigure(ap)
         Next
 
         vd.ActiveDocument.Redraw(True)
     End Sub
 
-    Private Function GetVdFigureFromPolyLine(PolyLine As Polyline) As vdFigure
-        For Each kvp As KeyValuePair(Of vdFigure, Polyline) In _PathsDictionary
+    Private Function GetVdFigureFromPolyLine(PolyLine As Geometry.Polyline) As vdFigure
+        For Each kvp As KeyValuePair(Of vdFigure, Geometry.Polyline) In _PathsDictionary
             ' Matching is by reference, so only the instance held in Paths finds its figure.
             If kvp.Value Is PolyLine Then Return kvp.Key
         Next
@@ -699,7 +699,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
     ''' <summary>
     ''' Returns an empty list for tools without a preset, so ActionDraw previews nothing for them.
     ''' </summary>
-    Private Function GetPreshapedPaths(pt As VelmeMex.Geometry.Point) As List(Of Polyline)
+    Private Function GetPreshapedPaths(pt As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
         Select Case _ActiveTool
             Case ToolEnum.ClusterOfVerticalLines
                 Return GetClusterOfVerticalPathLines(pt)
@@ -720,12 +720,12 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                     Return GetUpperSemiCirclePolyline(pt)
                 End If
             Case Else
-                Return New List(Of Polyline)
+                Return New List(Of Geometry.Polyline)
         End Select
     End Function
 
-    Private Function GetClusterOfVerticalPathLines(pt As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newShapes As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetClusterOfVerticalPathLines(pt As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newShapes As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
 
         Dim rect As Geometry.Rectangle = _currentModel.GetRectangle(pt)
         Dim cornerLL As VelmeMex.Geometry.Point = rect.LowerLeftPoint
@@ -737,7 +737,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim topBtn2 As VelmeMex.Geometry.Point = topBtn.PolarUp(_currentModel.Depth)
 
         For i As Integer = 1 To _currentModel.MaxVerticalPipes
-            newShapes.Add(New Polyline({topBtn, topBtn2}))
+            newShapes.Add(New Geometry.Polyline({topBtn, topBtn2}))
 
             topBtn = topBtn.PolarRight(sp)
             topBtn2 = topBtn2.PolarRight(sp)
@@ -748,8 +748,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
 #Region "ClasterOfHorizonalLInes"
 
-    Private Function GetClusterOfHorizontalLines(pt As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newShapes As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetClusterOfHorizontalLines(pt As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newShapes As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
 
         Dim rect As Geometry.Rectangle = _currentModel.GetRectangle(pt)
         Dim cornerLL As VelmeMex.Geometry.Point = rect.LowerLeftPoint
@@ -761,7 +761,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim side2 As VelmeMex.Geometry.Point = side.PolarRight(_currentModel.Width)
 
         For i As Integer = 1 To _currentModel.MaxHorizontalPipes
-            newShapes.Add(New Polyline({side, side2}))
+            newShapes.Add(New Geometry.Polyline({side, side2}))
 
             side = side.PolarUp(sp)
             side2 = side2.PolarUp(sp)
@@ -771,8 +771,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
     End Function
 #End Region
 
-    Private Function GetClusterOfVerticalAndHorizontalLines(pt As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newShapes As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetClusterOfVerticalAndHorizontalLines(pt As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newShapes As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
         newShapes.AddRange(GetClusterOfVerticalPathLines(pt))
         newShapes.AddRange(GetClusterOfHorizontalLines(pt))
         Return newShapes
@@ -780,8 +780,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
 #Region "ClusterOfSemiCircles"
 
-    Private Function GetClusterOfSemiCirclesPaths(center As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newShapes As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetClusterOfSemiCirclesPaths(center As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newShapes As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
 
         Dim sp As Double = _currentModel.UFHPlateTable.PipeSpacing
 
@@ -802,8 +802,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
 #End Region
 
-    Private Function GetHorizontalLine(center As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newShapes As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetHorizontalLine(center As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newShapes As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
 
         Dim sp As Double = _currentModel.UFHPlateTable.PipeSpacing
 
@@ -814,15 +814,15 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim p1 As VelmeMex.Geometry.Point = New VelmeMex.Geometry.Point(x1, y)          'left point 
         Dim p2 As VelmeMex.Geometry.Point = New VelmeMex.Geometry.Point(x2, y)          'right point
 
-        Dim line As Polyline = New VelmeMex.Geometry.Polyline({p1, p2})
+        Dim line As Geometry.Polyline = New VelmeMex.Geometry.Polyline({p1, p2})
 
         newShapes.Add(line)
 
         Return newShapes
     End Function
 
-    Private Function GetLowerSemiCirclePolyline(center As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newShapes As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetLowerSemiCirclePolyline(center As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newShapes As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
 
         Dim sp As Double = _currentModel.UFHPlateTable.PipeSpacing
         Dim width As Double = _currentModel.Width
@@ -834,7 +834,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         ' chain runs from the left end through one peak per vertical pipe to the right end.
         Dim bottomBtn2 As VelmeMex.Geometry.Point = semiLeftPoint.PolarRight(sp / 2).PolarUp(sp / 2)   'lower left/first center of a half circle-> middle point -bulge
 
-        Dim pl As Polyline = New Polyline({semiLeftPoint})
+        Dim pl As Geometry.Polyline = New Geometry.Polyline({semiLeftPoint})
 
         For i As Integer = 1 To _currentModel.MaxVerticalPipes
             pl.Vertexes.Add(New VelmeMex.Geometry.Vertex(bottomBtn2, 0))
@@ -860,8 +860,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Return newShapes
     End Function
 
-    Private Function GetUpperSemiCircleKILMA_FUTURAPaths(pt As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newSemiCircle As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetUpperSemiCircleKILMA_FUTURAPaths(pt As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newSemiCircle As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
 
         Dim sp As Double = _currentModel.UFHPlateTable.PipeSpacing
         Dim width As Double = _currentModel.Width
@@ -877,7 +877,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim p7 As VelmeMex.Geometry.Point = p2.PolarRight(sp / 2)
         Dim p8 As VelmeMex.Geometry.Point = p1.PolarRight(sp / 2)
 
-        Dim pl As Polyline = New Polyline({p6})
+        Dim pl As Geometry.Polyline = New Geometry.Polyline({p6})
 
         Dim lastV As VelmeMex.Geometry.Vertex = pl.Vertexes.ToList().First
         lastV.Bulge = -0.4142
@@ -927,8 +927,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
 #Region "Upper semi circle paths"
 
-    Private Function GetUpperSemiCirclePolyline(pt As VelmeMex.Geometry.Point) As List(Of Polyline)
-        Dim newShapes As List(Of Polyline) = New List(Of Polyline)
+    Private Function GetUpperSemiCirclePolyline(pt As VelmeMex.Geometry.Point) As List(Of Geometry.Polyline)
+        Dim newShapes As List(Of Geometry.Polyline) = New List(Of Geometry.Polyline)
 
         Dim sp As Double = _currentModel.UFHPlateTable.PipeSpacing
         Dim width As Double = _currentModel.Width
@@ -937,7 +937,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim cornerUR As VelmeMex.Geometry.Point = cornerUL.PolarRight(width)               'up right corner of first semi circle in the row
         Dim semiCentreFirst As VelmeMex.Geometry.Point = cornerUL.PolarRight(sp / 2).PolarDown(sp / 2)
 
-        Dim pl As Polyline = New Polyline({cornerUL})
+        Dim pl As Geometry.Polyline = New Geometry.Polyline({cornerUL})
 
         For i As Integer = 1 To _currentModel.MaxVerticalPipes
             pl.Vertexes.Add(New VelmeMex.Geometry.Vertex(semiCentreFirst, 0))
@@ -979,8 +979,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Select Case grip.Type
             Case aPoint.PointType.PolylineEdgePoint
                 Dim angle As Double = 0
-                If TypeOf grip.ExtraProperties Is Polyline.PolySegment Then
-                    angle = DirectCast(grip.ExtraProperties, Polyline.PolySegment).Angle
+                If TypeOf grip.ExtraProperties Is Geometry.Polyline.PolySegment Then
+                    angle = DirectCast(grip.ExtraProperties, Geometry.Polyline.PolySegment).Angle
                 End If
                 ' The two arcs span 45° to 135° and 225° to 315° relative to the segment
                 ' direction, one on each side of the segment. They sit at 1.5 grip radius around a
@@ -1108,7 +1108,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         _currentModel.CurveResolution = 12
         Dim vectorDrawfig As vdPolyline
 
-        For Each p As Polyline In _currentModel.Paths
+        For Each p As Geometry.Polyline In _currentModel.Paths
 
             vectorDrawfig = p.ToVdPolyline(_doc.vdDoc, Color.Blue)
             vd.ActiveDocument.Model.Entities.Add(vectorDrawfig)
@@ -1338,7 +1338,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
             Case ToolEnum.CreateLine
                 ' The cursor point is appended only to a temporary polyline; the working polyline
                 ' grows on mouse-up.
-                Dim ap As Polyline = New Polyline(_ActionDrawPolyline)
+                Dim ap As Geometry.Polyline = New Geometry.Polyline(_ActionDrawPolyline)
                 ap.VertexesEditable.Add(New VelmeMex.Geometry.Vertex(point))
                 ap.ToVdPolyline(_doc.vdDoc, Color.Red).Draw(act.Render)
                 NewVertexActionDraw(point, act)
@@ -1430,10 +1430,10 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                         ' vertexIndex counts segments. Segment i starts at vertex i, whose bulge
                         ' shapes that segment, so that vertex is the one ChangeBulge edits.
                         Dim vertexIndex As Integer = 0
-                        For Each ls As Polyline.PolySegment In _ActionDrawPolyline.PolySegments
+                        For Each ls As Geometry.Polyline.PolySegment In _ActionDrawPolyline.PolySegments
                             If _MouseDownPoint.DistanceFromPoint(ls.MidPoint) < SnapDistance Then
                                 _VertexInEdit = _ActionDrawPolyline.VertexesEditable.Item(vertexIndex)
-                                _BulgeLineSegment = New Polyline.PolySegment(ls)
+                                _BulgeLineSegment = New Geometry.Polyline.PolySegment(ls)
                                 SetActiveTool(ToolEnum.ChangeBulge)
                                 Exit For
                             Else
@@ -1458,7 +1458,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                             ' keep their indices matching.
                             _GeneratingPolyline.VertexesEditable.Insert(i + 1, New VelmeMex.Geometry.Vertex(pt))
                             _ActionDrawPolyline.VertexesEditable.Insert(i + 1, New VelmeMex.Geometry.Vertex(pt))
-                            Dim ln As Polyline = _GeneratingPolyline
+                            Dim ln As Geometry.Polyline = _GeneratingPolyline
                             ' ResetTools and UpdateDrawing rebuild the figures, so the path is
                             ' re-entered through its Paths instance and the tool is restored to
                             ' allow further insertions.
@@ -1477,7 +1477,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                             ' polyline. This holds only while both keep the same vertex order.
                             _GeneratingPolyline.VertexesEditable.RemoveAt(_ActionDrawPolyline.VertexesEditable.IndexOf(v))
                             _ActionDrawPolyline.VertexesEditable.Remove(v)
-                            Dim ln As Polyline = _GeneratingPolyline
+                            Dim ln As Geometry.Polyline = _GeneratingPolyline
                             ResetTools()
                             UpdateDrawing()
                             EnterPolylineEditMode(ln)
@@ -1518,7 +1518,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                 ' its position in the path navigator.
                 _currentModel.Paths.Remove(_GeneratingPolyline)
                 _currentModel.Paths.Add(_ActionDrawPolyline)
-                Dim ln As Polyline = _ActionDrawPolyline
+                Dim ln As Geometry.Polyline = _ActionDrawPolyline
                 ResetTools()
                 UpdateDrawing()
                 EnterPolylineEditMode(ln)
@@ -1531,7 +1531,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
                     ResetTools()
                     UpdateDrawing()
                 ElseIf element IsNot _ActiveFigure Then
-                    Dim lineUnderPoint As Polyline = _PathsDictionary.Item(element)
+                    Dim lineUnderPoint As Geometry.Polyline = _PathsDictionary.Item(element)
                     ResetTools()
                     UpdateDrawing()
                     EnterPolylineEditMode(GetVdFigureFromPolyLine(lineUnderPoint))

@@ -46,7 +46,7 @@ Namespace Tools.FloorHeating
         ''' <summary>
         ''' The closed pieces the perimeter is split into. Each becomes a new circuit.
         ''' </summary>
-        Private cutPolylines As New List(Of Polyline)
+        Private cutPolylines As New List(Of Geometry.Polyline)
         Private cutLinePartsInsideCircuit As New List(Of Line)
 
 #End Region ' Properties
@@ -299,7 +299,7 @@ Namespace Tools.FloorHeating
 
         End Function
 
-        Private Function GetCutCircuitFigures(c As Polyline) As IEnumerable(Of vdFigure)
+        Private Function GetCutCircuitFigures(c As Geometry.Polyline) As IEnumerable(Of vdFigure)
 
             Dim l As New List(Of vdFigure)
 
@@ -324,7 +324,7 @@ Namespace Tools.FloorHeating
             c.Changes.Add(UndoableChange.RemoveFromList(Of Piping.Elements.PipeRoute)(circuit.PipeRoute, project.PipeRoutes))
 
             With New ElementLabeler(project.Building)
-                For Each poly As Polyline In cutPolylines
+                For Each poly As Geometry.Polyline In cutPolylines
                     Dim name As String = .GetNewName(GetType(UnderfloorCircuit))
                     ' The route takes the number of the circuit name. A number part of 7 gives
                     ' "UF7".
@@ -359,7 +359,7 @@ Namespace Tools.FloorHeating
             cutLine = Nothing
             exitSegment = Nothing
             exitPoint = Nothing
-            cutPolylines = New List(Of Polyline)
+            cutPolylines = New List(Of Geometry.Polyline)
             cutLinePartsInsideCircuit = New List(Of Line)
 
         End Sub

@@ -65,7 +65,7 @@ Friend Class ChamferAngleHandler
             pipeTool.CreateConnectionPipe(
             name:="P" & ind1,
             flowDirection:=supplyPipe.PipeFluid,
-            pLine:=New Polyline({pt.RefSupplyPoint, pt.RefReturnPoint}),
+            pLine:=New Geometry.Polyline({pt.RefSupplyPoint, pt.RefReturnPoint}),
             fromElement:=supplyPipe.ToElement, toElement:=newFit, floor:=supplyPipe.Floor)
         newPipe.Color = supplyPipe.Color
         newPipe.PipeRoute = supplyPipe.PipeRoute

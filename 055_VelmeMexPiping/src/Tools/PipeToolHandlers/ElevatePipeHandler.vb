@@ -137,7 +137,7 @@ Public Class ElevatePipeHandler
                     newFitting.Color = fitt.Color
                     changes.Add(UndoableChange.AddToList(newFitting, pipe.Floor.Building.Elements))
                     fittingIndex += 1
-                    Dim newPipePoly As New Polyline( _
+                    Dim newPipePoly As New Geometry.Polyline( _
                         New Point() {v1, New Point(v1.X, v1.Y, newElevation, -1, -1)})
                     Dim newPipe As ConnectionPipe = pipeTool.CreateConnectionPipe("P" & pipeInd + 1, pipe.PipeFluid, newPipePoly, Nothing, Nothing, pipe.Floor)
                     newPipe.PipeRoute = pipe.PipeRoute

@@ -86,8 +86,8 @@ Namespace Tools.PipeToolHandlers
             ' This holds the finished runs plus the run in progress, which ends at the cursor
             ' point.
             Dim pointLists As System.Collections.Generic.List(Of System.Collections.Generic.List(Of ConnectionPoint)) = GetAllPlinePointsPlusCurrent(pt)
-            Dim pipe3DPolyLines As System.Collections.Generic.List(Of Polyline) = GetPipe3DPolyLines(pointLists)
-            For Each pipeLine As Polyline In pipe3DPolyLines
+            Dim pipe3DPolyLines As System.Collections.Generic.List(Of Geometry.Polyline) = GetPipe3DPolyLines(pointLists)
+            For Each pipeLine As Geometry.Polyline In pipe3DPolyLines
                 ' A run with fewer than two vertices has no segment to draw. The first run before
                 ' any pick holds only the cursor point.
                 If pipeLine.Vertexes.Count < 2 Then
@@ -153,7 +153,7 @@ Namespace Tools.PipeToolHandlers
             Return tooltipText
         End Function
 
-        Private Function GetPipeColor(pipeLine As Polyline, polylines As System.Collections.Generic.List(Of Polyline), currentPoint As ConnectionPoint) As System.Drawing.Color
+        Private Function GetPipeColor(pipeLine As Geometry.Polyline, polylines As System.Collections.Generic.List(Of Geometry.Polyline), currentPoint As ConnectionPoint) As System.Drawing.Color
             ' Loop pipes are always Firebrick, whatever fluid the points carry.
             If pipeTool.PipeType = PipeTool.PipeTypes.LoopPipe Then
                 Return System.Drawing.Color.Firebrick
@@ -198,15 +198,15 @@ Namespace Tools.PipeToolHandlers
                                 End Sub)
         End Sub
 
-        Public Function GetPipe3DPolyLines(pointLists As System.Collections.Generic.List(Of System.Collections.Generic.List(Of ConnectionPoint))) As System.Collections.Generic.List(Of Polyline)
-            Dim polylines As New System.Collections.Generic.List(Of Polyline)
+        Public Function GetPipe3DPolyLines(pointLists As System.Collections.Generic.List(Of System.Collections.Generic.List(Of ConnectionPoint))) As System.Collections.Generic.List(Of Geometry.Polyline)
+            Dim polylines As New System.Collections.Generic.List(Of Geometry.Polyline)
 
             ' This must run before the vertices are built, because each vertex takes its Z from
             ' its point.
             CorrectElevations(pointLists)
 
             For Each pointList As System.Collections.Generic.List(Of ConnectionPoint) In pointLists
-                Dim pipeLine As Polyline = New Polyline()
+                Dim pipeLine As Geometry.Polyline = New Geometry.Polyline()
                 For Each point In pointList
                     Dim pipeVertex As Vertex = New Vertex(point, 0)
                     pipeVertex.Bulge = point.Bulge
@@ -243,7 +243,7 @@ Namespace Tools.PipeToolHandlers
             Return polylines
         End Function
 
-        Private Sub CorrectPlinesAngles(points As System.Collections.Generic.List(Of ConnectionPoint), pline As Polyline)
+        Private Sub CorrectPlinesAngles(points As System.Collections.Generic.List(Of ConnectionPoint), pline As Geometry.Polyline)
 
             Dim ptsCount As Integer = points.Count
 
@@ -411,7 +411,7 @@ Namespace Tools.PipeToolHandlers
         ''' first pipe starts at fromE and only the last ends at toE; a single segment joins fromE
         ''' to toE directly. The counters are ByRef, so numbering continues across calls.
         ''' </summary>
-        Protected Function CreateConnectionPipesPlusFittingsAndPrepareChanges(pline As Polyline, fromE As Architectural.Elements.Element, toE As Architectural.Elements.Element, pipeFluid As PipeRunningFluid, pipesCreated As System.Collections.Generic.List(Of ConnectionPipe), ByRef pipesCount As Integer, ByRef fittingsCount As Integer, Optional FromElementConnectionPortName As String = "", Optional ToElementConnectionPortName As String = "") As System.Collections.Generic.List(Of UndoableChange)
+        Protected Function CreateConnectionPipesPlusFittingsAndPrepareChanges(pline As Geometry.Polyline, fromE As Architectural.Elements.Element, toE As Architectural.Elements.Element, pipeFluid As PipeRunningFluid, pipesCreated As System.Collections.Generic.List(Of ConnectionPipe), ByRef pipesCount As Integer, ByRef fittingsCount As Integer, Optional FromElementConnectionPortName As String = "", Optional ToElementConnectionPortName As String = "") As System.Collections.Generic.List(Of UndoableChange)
 
             Dim changes As New System.Collections.Generic.List(Of UndoableChange)
             Dim pcreated As New System.Collections.Generic.List(Of ConnectionPipe)
@@ -488,7 +488,7 @@ Namespace Tools.PipeToolHandlers
             Return changes
         End Function
 
-        Private Sub AddStopEndsAccessories(accsLib As Products.PipeAccessoriesLibrary, fromElement As Architectural.Elements.Element, toElement As Architectural.Elements.Element, pline As Polyline, changes As System.Collections.Generic.List(Of UndoableChange), ByRef fittingsCounter As Integer)
+        Private Sub AddStopEndsAccessories(accsLib As Products.PipeAccessoriesLibrary, fromElement As Architectural.Elements.Element, toElement As Architectural.Elements.Element, pline As Geometry.Polyline, changes As System.Collections.Generic.List(Of UndoableChange), ByRef fittingsCounter As Integer)
             ' An end cap is only considered when at least one end is unconnected, and only the
             ' missing to-end gets one.
             If fromElement IsNot Nothing AndAlso toElement IsNot Nothing Then Exit Sub

@@ -81,7 +81,7 @@ Namespace Tools.PipeToolHandlers
       Dim cnt2 As Integer = pipeTool.Building.CountElements(GetType(PipeFitting)) + 1
       Dim cnt3 As Integer = pipeTool.Project.PipeRoutes.Count + 1
       ' -- create simple polylines from the points entered.
-      Dim polylines As List(Of Polyline) = GetPipe3DPolyLines(pipeTool.PointLists)
+      Dim polylines As List(Of Geometry.Polyline) = GetPipe3DPolyLines(pipeTool.PointLists)
       Dim pipes As New List(Of ConnectionPipe)
       For i As Integer = 0 To polylines.Count - 1
         Dim fromPt As ConnectionPoint = pipeTool.PointLists(i)(0)

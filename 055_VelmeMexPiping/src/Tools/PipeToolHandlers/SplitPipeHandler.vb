@@ -79,7 +79,7 @@ Namespace Tools.PipeToolHandlers
         ' -- p1's outlet accessories are removed from p1 
         changes.AddRange(UndoableChange.ClearListChanges(p1.OutletAccessories))
         'create a second pipe starting from the fitting's location to p1's old ToPoint.
-        Dim p2 As ConnectionPipe = pipeTool.CreateConnectionPipe(pipeName, p1.PipeFluid, New Polyline(p2FromPoint, p1.ToPoint), fitting, p1.ToElement, p1.Floor)
+        Dim p2 As ConnectionPipe = pipeTool.CreateConnectionPipe(pipeName, p1.PipeFluid, New Geometry.Polyline(p2FromPoint, p1.ToPoint), fitting, p1.ToElement, p1.Floor)
         If Not p2.HasVerticalSegment Then p2.Elevation = p1.Elevation
         p2.PipeRoute = p1.PipeRoute
         p2.Color = p1.Color

@@ -29,7 +29,7 @@ Namespace Tools.Roofs.Handlers
             MyBase.New(tool)
         End Sub
 
-        Private finishedPerimeter As Polyline
+        Private finishedPerimeter As Geometry.Polyline
 
         Private currentPhase As Phase
 
@@ -105,7 +105,7 @@ Namespace Tools.Roofs.Handlers
                 cmdPrompt = L("Finish perimeter", "Ολοκλήρωση περιμέτρου")
             End If
 
-            figures.Add(New Polyline(False, ClickedPoints.Concat({point}).ToArray()).ToVdPolyline(Document, Color.Blue))
+            figures.Add(New Geometry.Polyline(False, ClickedPoints.Concat({point}).ToArray()).ToVdPolyline(Document, Color.Blue))
             Return New ActionDrawResult(point, figures, cmdPrompt)
         End Function
 
@@ -269,7 +269,7 @@ Namespace Tools.Roofs.Handlers
         ''' being the first ridge point.
         ''' </summary>
         Private Sub PerimeterSelected(points As Point())
-            finishedPerimeter = New Polyline(True, points)
+            finishedPerimeter = New Geometry.Polyline(True, points)
             ClickedPoints.Clear()
             Me.snapper.ClearTries()
             Dim segments As List(Of Line) = finishedPerimeter.LineSegments
@@ -296,7 +296,7 @@ Namespace Tools.Roofs.Handlers
         Private Function BuildRoof() As Roof
             ' The offset outline is flattened and made anticlockwise before it is cut and
             ' projected.
-            Dim offsetPolyline As Polyline = GetOffsetPolyline(finishedPerimeter, tool.Offset).WithZ(0)
+            Dim offsetPolyline As Geometry.Polyline = GetOffsetPolyline(finishedPerimeter, tool.Offset).WithZ(0)
             offsetPolyline.EnsureAntiClockwise()
 
             Try
@@ -311,11 +311,11 @@ Namespace Tools.Roofs.Handlers
             End Try
         End Function
 
-        Private Function CreateRoofFaces(offsetPolyline As Polyline) As RoofFace()
+        Private Function CreateRoofFaces(offsetPolyline As Geometry.Polyline) As RoofFace()
             Dim planes As List(Of Plane) = GetPlanes().ToList()
             ' Splits the offset outline along the ridge. Each piece is then matched to the plane
             ' on its side.
-            Dim cutPolylines As List(Of Polyline) = offsetPolyline.CutBy(Me.ridge, True).ToList()
+            Dim cutPolylines As List(Of Geometry.Polyline) = offsetPolyline.CutBy(Me.ridge, True).ToList()
             Dim faces As List(Of RoofFace) = (From cp In cutPolylines
                         Select GetFace(cp, planes)).ToList()
             Dim elevationCorrection As Double = GetFacesElevationCorrection(offsetPolyline, faces)
@@ -329,7 +329,7 @@ Namespace Tools.Roofs.Handlers
         ''' floor top at 3.0, the faces' bottom at -0.8, a 30° first slope and a 0.5 offset, the
         ''' result is 3.0 + 0.8 - tan(30°)·0.5 ≈ 3.511. Only the first slope enters the drop term.
         ''' </summary>
-        Private Function GetFacesElevationCorrection(offsetPolyline As Polyline, faces As IEnumerable(Of RoofFace)) As Double
+        Private Function GetFacesElevationCorrection(offsetPolyline As Geometry.Polyline, faces As IEnumerable(Of RoofFace)) As Double
             Dim facesBottomElevation As Double = HeightSpan.FromPoints(
                 faces.SelectMany(
                 Function(f) f.Points).ToArray()).Bottom
@@ -343,13 +343,13 @@ Namespace Tools.Roofs.Handlers
             Return newRoofZ
         End Function
 
-        Private Function GetFace(cutPolyline As Polyline, planes As List(Of Plane)) As RoofFace
+        Private Function GetFace(cutPolyline As Geometry.Polyline, planes As List(Of Plane)) As RoofFace
             cutPolyline.EnsureAntiClockwise()
 
             ' Centroid may yield Nothing, in which case the polyline's Center decides which side
             ' of the ridge the piece lies on.
             Dim plane As Plane = GetPlane(planes, If(cutPolyline.Centroid(), cutPolyline.Center()))
-            Dim projectedCutPolyline As Polyline = cutPolyline.ProjectOn(plane)
+            Dim projectedCutPolyline As Geometry.Polyline = cutPolyline.ProjectOn(plane)
             Dim ridgeEdge As Line = GetEdge(Me.ridge, cutPolyline).GetReversed()
             Return New RoofFace(projectedCutPolyline.Points,
                         New Edge(ridgeEdge, (90 - tool.Slope1Degrees).DToR()))
@@ -359,7 +359,7 @@ Namespace Tools.Roofs.Handlers
         ''' Sorts segments by how close their direction is to the ridge's, modulo π. Among equally
         ''' parallel segments, the one whose midpoint is farthest from the ridge line wins.
         ''' </summary>
-        Private Function GetEdge(ridge As Line, cutPolyline As Polyline) As Line
+        Private Function GetEdge(ridge As Line, cutPolyline As Geometry.Polyline) As Line
             Dim segmentList = (
                 From s In cutPolyline.LineSegments
                 Select New With {

@@ -2,8 +2,8 @@ Imports VelmeMex.Architectural.Elements
 Imports VelmeMex.Geometry
 Namespace Tools.Roofs.Handlers
     Public Class PossibleRoofPerimeter
-        Public Outer As Polyline
-        Public Inner As Polyline
+        Public Outer As Geometry.Polyline
+        Public Inner As Geometry.Polyline
 
         ''' <summary>
         ''' Keeps every closed perimeter of the floor that still has an inward offset of 0.5. A

@@ -49,7 +49,7 @@ Namespace Tools.Roofs.Handlers
             End Get
         End Property
 
-        Protected Function GetNewRoofElevation(offsetPolyline As Polyline) As Double
+        Protected Function GetNewRoofElevation(offsetPolyline As Geometry.Polyline) As Double
             If Building Is Nothing Then Return 0
             ' Only walls of the active floor count: their bounding box must fit in the perimeter
             ' box grown by 0.05, and their gross outline must lie inside the offset perimeter.
@@ -82,7 +82,7 @@ Namespace Tools.Roofs.Handlers
             RaiseEvent UndoCommand(command)
         End Sub
 
-        Protected Function GetOffsetPolyline(inputPolyline As Polyline, offset As Double) As Polyline
+        Protected Function GetOffsetPolyline(inputPolyline As Geometry.Polyline, offset As Double) As Geometry.Polyline
             ' This sets IsClosed on the caller's polyline itself, not on a copy.
             inputPolyline.IsClosed = True
             ' A zero or negative offset gives an unchanged copy. Only the first outside offset
@@ -141,7 +141,7 @@ Namespace Tools.Roofs.Handlers
             Return possiblePerimeters.FirstOrDefault(Function(p) p.Inner.Includes(point))
         End Function
 
-        Protected Function GetLowestSegmentSelectionFigures(finishedPerimeter As Polyline, pt As Point, Optional slopeDegrees As Double? = Nothing) As IEnumerable(Of vdFigure)
+        Protected Function GetLowestSegmentSelectionFigures(finishedPerimeter As Geometry.Polyline, pt As Point, Optional slopeDegrees As Double? = Nothing) As IEnumerable(Of vdFigure)
             ' The segment whose midpoint is nearest the click is the low eave. An empty perimeter
             ' makes First throw.
             Dim lowestSegment As Line = finishedPerimeter.LineSegments.OrderBy(Function(seg) seg.MidPoint.Distance2D(pt)).First

@@ -24,7 +24,7 @@ Namespace Tools.Roofs.Handlers
 
     Private snapper As PointSnapper
     Private currentPhase As Phase = Phase.WaitingForFirstPerimeterPoint
-    Private finishedPerimeter As Polyline
+    Private finishedPerimeter As Geometry.Polyline
 
 #End Region
 
@@ -107,7 +107,7 @@ Namespace Tools.Roofs.Handlers
       If ClickedPoints.Count > 2 AndAlso point.Equals2D(ClickedPoints.First, 0.001) Then
         message = "Finish perimeter".L("Ολοκλήρωση περιμέτρου")
       End If
-      figures.Add(New Polyline(False, ClickedPoints.Concat({point}).ToArray).ToVdPolyline(Document, Color.Blue))
+      figures.Add(New Geometry.Polyline(False, ClickedPoints.Concat({point}).ToArray).ToVdPolyline(Document, Color.Blue))
       Return New ActionDrawResult(point, figures, message)
     End Function
 
@@ -147,7 +147,7 @@ Namespace Tools.Roofs.Handlers
         tool.ClickedPoints.Add(point)
         currentPhase = Phase.FirstPerimeterPointClicked_WaitingForIntermediatePerimeterPoint
       Else
-        finishedPerimeter = New Polyline(True, possiblePerimeter.Outer.Points.ToArray)
+        finishedPerimeter = New Geometry.Polyline(True, possiblePerimeter.Outer.Points.ToArray)
         currentPhase = Phase.PerimeterFinished_WaitingToSelectLowestSegment
         ' Clearing the snap targets leaves the lowest-edge pick unsnapped.
         snapper.ClearTries()
@@ -158,7 +158,7 @@ Namespace Tools.Roofs.Handlers
       ' The closing click is not added to ClickedPoints, because the closed polyline already joins
       ' the last point back to the first.
       If TypeOf point Is SnappedPoint AndAlso point.Equals2D(ClickedPoints.First, 0.001) Then
-        finishedPerimeter = New Polyline(True, ClickedPoints.ToArray)
+        finishedPerimeter = New Geometry.Polyline(True, ClickedPoints.ToArray)
         snapper.ClearTries()
         currentPhase = Phase.PerimeterFinished_WaitingToSelectLowestSegment
         Return
@@ -205,11 +205,11 @@ Namespace Tools.Roofs.Handlers
       ' from the lowest edge at Slope1Degrees.
       interiorPerpendicularEndPoint = lowestSegment.MidPoint.PolarTowardsWithSlope(interiorPerpendicularEndPoint, 1, Angle.DToR(tool.Slope1Degrees))
       Dim roofPlane As Plane = New Plane(lowestSegment.FromPoint, lowestSegment.ToPoint, interiorPerpendicularEndPoint)
-      Dim offsetPolyline As Polyline = GetOffsetPolyline(finishedPerimeter, tool.Offset)
+      Dim offsetPolyline As Geometry.Polyline = GetOffsetPolyline(finishedPerimeter, tool.Offset)
       ' The winding is fixed before projection so the face points always run anticlockwise,
       ' whichever way the user clicked.
       offsetPolyline.EnsureAntiClockwise()
-      Dim projectedPolyline As Polyline = offsetPolyline.ProjectOn(roofPlane)
+      Dim projectedPolyline As Geometry.Polyline = offsetPolyline.ProjectOn(roofPlane)
       ' The offset shifts every edge, so the lowest edge is found again as the offset segment
       ' nearest the original lowest edge's midpoint.
       Dim lowestResultSegment As Line = offsetPolyline.LineSegments.OrderBy(Function(seg) seg.MidPoint.Distance2D(lowestSegment.MidPoint)).First
@@ -227,7 +227,7 @@ Namespace Tools.Roofs.Handlers
     ''' on the higher of the lowest wall top and the lowest beam top.
     ''' </summary>
     Private Function GetElevationDisplacement(ByVal face As RoofFace) As Double
-      Dim facePolyline As Polyline = New Polyline(face.Points, True)
+      Dim facePolyline As Geometry.Polyline = New Geometry.Polyline(face.Points, True)
       Dim wallsBelow As List(Of Wall) = GetWallsBelow(facePolyline).ToList
       ' A 20-unit vertical line from floor level at each wall's exterior midpoint samples the roof
       ' plane height above that wall.
@@ -250,11 +250,11 @@ Namespace Tools.Roofs.Handlers
       Return displacement
     End Function
 
-    Private Function GetWallsBelow(ByVal roofPolyline As Polyline) As IEnumerable(Of Wall)
+    Private Function GetWallsBelow(ByVal roofPolyline As Geometry.Polyline) As IEnumerable(Of Wall)
       Return Building.Elements.OfType(Of Wall).Where(Function(w) w.Floor Is Building.ActiveFloor).Where(Function(w) roofPolyline.Overlaps(w.GrossPolyline))
     End Function
 
-    Private Function GetBeamsBelow(ByVal roofPolyline As Polyline) As IEnumerable(Of Beam)
+    Private Function GetBeamsBelow(ByVal roofPolyline As Geometry.Polyline) As IEnumerable(Of Beam)
       Return Building.Elements.OfType(Of Beam).Where(Function(w) w.Floor Is Building.ActiveFloor).Where(Function(w) roofPolyline.Overlaps(w.Bottom))
     End Function
 

@@ -65,7 +65,7 @@ Namespace Tools.Roofs.Handlers
                 End If
                 ' The rubber-band preview is an open line through the clicked points and the
                 ' cursor.
-                result.Add((New Polyline(False, ClickedPoints.Concat({point}).ToArray)).
+                result.Add((New Geometry.Polyline(False, ClickedPoints.Concat({point}).ToArray)).
                            ToVdPolyline(Document, System.Drawing.Color.Blue, 100,
                                         , , False))
                 Return New ActionDrawResult(point, result, description)
@@ -110,7 +110,7 @@ Namespace Tools.Roofs.Handlers
         Private Function BuildRoof() As Roof
             ' Vertices are flattened to Z 0. The faces are lifted to their real elevation
             ' afterwards.
-            Dim outerPoly = (New Polyline(ClickedPoints, False) With {.IsClosed = True}).WithZ(0)
+            Dim outerPoly = (New Geometry.Polyline(ClickedPoints, False) With {.IsClosed = True}).WithZ(0)
             Dim innerPoly = GetOffsetPolyline(outerPoly, tool.Offset)
             ' A self-intersecting offset gives no roof. Reset is not reached, so the clicked
             ' points are kept.
@@ -129,11 +129,11 @@ Namespace Tools.Roofs.Handlers
             Return roof
         End Function
 
-        Private Function IsValidInput(polyline As Polyline) As Boolean
+        Private Function IsValidInput(polyline As Geometry.Polyline) As Boolean
             Return Not polyline.IsSelfIntersecting()
         End Function
 
-        Private Function CreateRoofFaces(offsetPolyline As Polyline, slope As Double) As IEnumerable(Of RoofFace)
+        Private Function CreateRoofFaces(offsetPolyline As Geometry.Polyline, slope As Double) As IEnumerable(Of RoofFace)
             ' Orientation decides which side of each edge is inside for the skeleton.
             offsetPolyline.EnsureAntiClockwise()
             Dim edges = Edge.FromPolyline(offsetPolyline, slope)

@@ -1,5 +1,5 @@
 Namespace Elements
-Partial Public Class PolylineElement
+Partial Public Class Polyline
     ''' <summary>
     ''' The drawn polyline (the same object as fez). The property grid edits it through the paths
     ''' "Polyline.IsClosed" and "Polyline.Vertexes"; grips and bounding box are refreshed by
