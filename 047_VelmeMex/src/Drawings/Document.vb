@@ -267,9 +267,10 @@ Public Class Document
 
   ''' <summary>
   ''' An insert of a loaded block (see LoadBlock) at the point, turned by Rotation (radians) and
-  ''' scaled evenly, on the layer. The insert is returned for the caller's figures and not added
-  ''' to the drawing; the model is the only layout, and no property-changed events are raised
-  ''' here. Nothing when the block is Nothing.
+  ''' scaled evenly, on the layer, added to the drawing (the print forms and riser blocks are
+  ''' inserted by this call alone) and returned for the caller's figures, which add it no second
+  ''' time; the model is the only layout, and no property-changed events are raised here.
+  ''' Nothing when the block is Nothing.
   ''' </summary>
   Public Function InsertBlock(Block As vdBlock,
                               InsertionPoint As gPoint,
@@ -280,7 +281,7 @@ Public Class Document
                               Optional dicAttributes As Dictionary(Of String, String) = Nothing,
                               Optional throwPropertyChanged As Boolean = True) As vdInsert
     If Block Is Nothing Then Return Nothing
-    Return CreateVDInsert(False, Block, InsertionPoint, Layer, Rotation, Scale, Scale, Scale, dicAttributes)
+    Return CreateVDInsert(True, Block, InsertionPoint, Layer, Rotation, Scale, Scale, Scale, dicAttributes)
   End Function
 
   ''' <summary>
