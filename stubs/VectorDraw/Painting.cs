@@ -119,12 +119,10 @@ namespace VectorDraw.Render
                 Vertex a = v[i], b = v[(i + 1) % n];
                 if (Math.Abs(a.Bulge) > 1e-9)
                 {
-                    // A bulge is tan(sweep / 4); the arc runs from a to b.
-                    double sweep = 4 * Math.Atan(a.Bulge), chord = a.Distance2D(b);
-                    double r = chord / (2 * Math.Sin(Math.Abs(sweep) / 2));
-                    double mid = a.GetAngle(b) + (Math.PI / 2 - sweep / 2);
-                    var c = a.Polar(mid, r);
-                    pts.AddRange(Arc(c, r, c.GetAngle(a), sweep).Skip(1));
+                    // A bulge is tan(sweep / 4); the arc runs from a to b, its centre on the bulge's side.
+                    double sweep = 4 * Math.Atan(a.Bulge);
+                    var arc = VectorDraw.Professional.Internal.Intersections.BulgeArc(a, b, a.Bulge);
+                    pts.AddRange(Arc(arc.C, arc.R, arc.C.GetAngle(a), sweep).Skip(1));
                 }
                 else pts.Add(b);
             }
