@@ -26,6 +26,28 @@ Namespace Tests
             Assert.AreEqual(ElectricalStandard.BS7671, board.IncomerCircuit.Cable.Grouping.Standard)
         End Sub
 
+        <TestMethod()> Public Sub NewProjectHasAWallTypeToDrawWith()
+            ' The Building model's wall tool draws only with a wall construction type: a new project
+            ' takes its types from the program's template.
+            Dim project = CType(VelmeMex.Applications.MainForms.FormsApplication.Current.GetNewProject(), ElectricalProject)
+            Assert.IsTrue(project.Building.ConstructionTypes.Any(Function(c) c.ElementType = Architectural.Elements.ConstructionType.ElementTypes.Walls))
+        End Sub
+
+        <TestMethod()> Public Sub SinglelinePageStandsOnItsForm()
+            ' A board's single-line diagram split in forms, as the reports and the board's PDF draw
+            ' it: the page holds the A3 print form around the diagram.
+            Dim project As New ElectricalProject("Job single-line", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, project.ElectricalSettings))
+            Dim doc As New VelmeMex.Drawings.Document
+            Dim sl As New Sketches.Singleline(doc, project.ElectricalSettings, Sketches.Singleline.FormatModes.SplitInForms)
+            sl.PreparePinakasPages(project, board, True, False)
+            sl.DrawPinakas(project, 1)
+            Dim form = doc.Entities.OfType(Of VectorDraw.Professional.vdFigures.vdInsert).FirstOrDefault(Function(i) i.Block.Name.StartsWith("A3_landscape", StringComparison.OrdinalIgnoreCase))
+            Assert.IsNotNull(form)
+            Assert.IsTrue(doc.vdDoc.Model.GetExtents().Width > 390)
+        End Sub
+
         <TestMethod()> Public Sub SavedProjectOpensBack()
             Dim project = VelmeMex.Tests.TestBed.Current.project
             Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
