@@ -265,7 +265,7 @@ Public Class Room
     End Property
 
     Public Function ContainsDiscoveredSurfaces() As Boolean
-        Return Me.Surfaces.Any(Function(s) s.AddedBy = Architectural.Elements.AddedBy.SurfaceDiscoverer)
+        Return Me.Surfaces.Any(Function(s) s.AddedBy = Architectural.Elements.AddedBy.Discovery)
     End Function
 
     ''' <summary>

@@ -45,8 +45,11 @@ Public MustInherit Class Element
     ''' </summary>
     Protected _BoundingBox As New Box
     Protected _Selected As Boolean
-    Protected _Visible2D As Boolean = True
-    Protected _Visible3D As Boolean = True
+    ''' <summary>
+    ''' Whether the element is drawn in the plan and in 3-D; not stored with the project.
+    ''' </summary>
+    Protected _Visible2D As New TBoolean(True, False)
+    Protected _Visible3D As New TBoolean(True, False)
     Protected _SnapPoints As New List(Of aPoint)
 #End Region
 
@@ -178,19 +181,19 @@ Public MustInherit Class Element
 
     Public Overridable Property Visible2D As Boolean
         Get
-            Return _Visible2D
+            Return _Visible2D.Value
         End Get
         Set(value As Boolean)
-            _Visible2D = value
+            _Visible2D.Value = value
         End Set
     End Property
 
     Public Overridable Property Visible3D As Boolean
         Get
-            Return _Visible3D
+            Return _Visible3D.Value
         End Get
         Set(value As Boolean)
-            _Visible3D = value
+            _Visible3D.Value = value
         End Set
     End Property
 

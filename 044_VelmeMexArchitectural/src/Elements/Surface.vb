@@ -50,7 +50,7 @@ Public Class Surface
     Private _Angle As New TDouble()
     Private _DepthZ As New TDouble()
     Private _WallColor As TInteger = New TInteger(WallColor.UndefinedS, "", "", Decimal.MinValue, Decimal.MaxValue, 1, "COLOR_FLAG")
-    Private _AddedBy As TInteger = New TInteger(AddedBy.SurfaceDiscoverer)
+    Private _AddedBy As TInteger = New TInteger(AddedBy.User)
     Private _UserSpecifiedArea As New TDouble()
     Private _ExposedPerimeter As New TDouble()
     ''' <summary>
@@ -83,8 +83,7 @@ Public Class Surface
     Public Sub New()
     End Sub
     ''' <summary>
-    ''' AddedBy has no setter, so this is the only way it can differ from SurfaceDiscoverer (the
-    ''' default, with area and U from the model; User-added surfaces pass User). Area, U, Gw and the
+    ''' AddedBy has no setter, so this is the only way it can differ from User. Area, U, Gw and the
     ''' Orientation setter branch on it.
     ''' </summary>
     Public Sub New(addedBy As AddedBy)
@@ -580,13 +579,13 @@ Public Class Surface
         Return s
     End Function
     ''' <summary>
-    ''' The copy gets a new guid and keeps the default AddedBy.SurfaceDiscoverer, so its Area and U
-    ''' come from the model. UserSpecifiedArea is not copied.
+    ''' The copy gets a new guid and keeps the AddedBy of the surface it copies, so a surface the
+    ''' discoverer cut keeps its Area and U from the model. UserSpecifiedArea is not copied.
     ''' HeatingType, CoolingType, Tilt, WallColor, Bi, InsulationCategory, the three shading objects
     ''' and Owner are not copied either.
     ''' </summary>
     Public Function Clone() As Surface
-        Dim s As New Surface
+        Dim s As New Surface(AddedBy)
         s.ElementType = ElementType
         s.ContactType = ContactType
         s.Element = Me.Element

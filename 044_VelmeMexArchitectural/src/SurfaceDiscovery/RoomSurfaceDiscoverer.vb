@@ -232,7 +232,7 @@ Namespace SurfaceDiscovery
 
             ' Interior slabs are ToArchElement, so GetFinalSurfaces passes them through without
             ' looking at the other side.
-            Dim surfaces = (From v In intersections Select New Surface With {.ElementType = slab.ConstructionType,
+            Dim surfaces = (From v In intersections Select New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = slab.ConstructionType,
                             .Element = slab, .ContactType = If(slab.IsInterior, SurfaceContactType.ToArchElement, SurfaceContactType.ToExterior),
                             .TiltType = SurfaceTiltType.Horizontal, .OuterPolyline = v}).ToList
             surfaces.ForEach(Sub(s) s.SetOutVector(part = RoomPart.Top))
@@ -308,7 +308,7 @@ Namespace SurfaceDiscovery
             For Each b In beamsInRoom
                 Dim intersection = b.Line.LineIntersection(roomPolylineSegment, Settings.BeamDistanceTolerance)
                 If intersection IsNot Nothing Then
-                    Dim beamSurface As New Surface With {.ElementType = b.Beam.ConstructionType, .TiltType = SurfaceTiltType.Vertical}
+                    Dim beamSurface As New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = b.Beam.ConstructionType, .TiltType = SurfaceTiltType.Vertical}
                     beamSurface.OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(intersection.WithZ(0), b.Beam.AbsoluteBottom, b.Beam.AbsoluteBottom + b.Beam.Height)
                     beamSurface.Element = b.Beam
                     result.Add(beamSurface)
@@ -335,7 +335,7 @@ Namespace SurfaceDiscovery
             ' The soffit runs from the overhang edge to its projection on the wall's interior
             ' line, at the beam's bottom height.
             Dim polyline = (New Geometry.Polyline(True, {line.FromPoint, line.ToPoint, beyondWall.ToPoint, beyondWall.FromPoint})).WithZ(beam.AbsoluteBottom)
-            Dim newSurface = New Surface With {.Element = beam, .ElementType = beam.ConstructionType, .TiltType = SurfaceTiltType.Horizontal,
+            Dim newSurface = New Surface(AddedBy.SurfaceDiscoverer) With {.Element = beam, .ElementType = beam.ConstructionType, .TiltType = SurfaceTiltType.Horizontal,
                                     .ContactType = SurfaceContactType.ToArchElement, .CoolingType = SurfaceCoolingType.NonParticipating, .OuterPolyline = polyline}
             Return {newSurface}
         End Function
@@ -379,7 +379,7 @@ Namespace SurfaceDiscovery
         Private Function GetColumnSurface(column As Column, roomPolylineSegment As Line) As Surface
             Dim surfaceBaseLine As Line = GetSurfaceBaseline(column, roomPolylineSegment)
 
-            Dim result As New Surface With {.ElementType = column.ConstructionType, .TiltType = SurfaceTiltType.Vertical}
+            Dim result As New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = column.ConstructionType, .TiltType = SurfaceTiltType.Vertical}
             Dim topPoint As Double = column.AbsoluteBottom + column.Height
 
             ' A column face stops at the underside of a beam it touches. For example, a column
@@ -436,7 +436,7 @@ Namespace SurfaceDiscovery
 
             Dim rigidPolylines = GetWallInteriorPolylines(wall, surfaceBaseLine).ToList
             For Each polyline In rigidPolylines
-                Dim surface As New Surface With {.Element = wall, .Label = wall.Name, .Tilt = 90, .OuterPolyline = polyline,
+                Dim surface As New Surface(AddedBy.SurfaceDiscoverer) With {.Element = wall, .Label = wall.Name, .Tilt = 90, .OuterPolyline = polyline,
                     .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical}
 
                 If wall.ConcretePercentage > 0 AndAlso wall.ConcreteConstructionType IsNot Nothing Then _
@@ -506,7 +506,7 @@ Namespace SurfaceDiscovery
 
         Private Function GetWallGroundSurface(wall As Wall, polylineSegment As Line, surfaceBaseLine As Line) As Surface
             Dim groundHeight As Double = wall.Height * wall.GroundPercentage / 100
-            Dim result As Surface = New Surface With {.Label = wall.Name & "-έδαφος", .ElementType = wall.ConstructionType,
+            Dim result As Surface = New Surface(AddedBy.SurfaceDiscoverer) With {.Label = wall.Name & "-έδαφος", .ElementType = wall.ConstructionType,
                 .TiltType = SurfaceTiltType.Vertical, .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(surfaceBaseLine, wall.AbsoluteBottom, wall.AbsoluteBottom + groundHeight),
                 .Element = wall, .ContactType = SurfaceContactType.ToGround, .BearingMinDepth = wall.BottomBearingDepth, .BearingMaxDepth = wall.TopBearingDepth}
             Return result
@@ -514,7 +514,7 @@ Namespace SurfaceDiscovery
 
         Private Function GetWallConcreteSurface(wall As Wall, polylineSegment As Line, surfaceBaseLine As Line) As Surface
             Dim concreteHeight As Double = wall.Height * wall.ConcretePercentage / 100
-            Dim result As Surface = New Surface With {.Label = wall.Name & "-Φ.Ο.", .ElementType = wall.ConcreteConstructionType,
+            Dim result As Surface = New Surface(AddedBy.SurfaceDiscoverer) With {.Label = wall.Name & "-Φ.Ο.", .ElementType = wall.ConcreteConstructionType,
                 .TiltType = SurfaceTiltType.Vertical, .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(surfaceBaseLine, wall.AbsoluteTop - concreteHeight, wall.AbsoluteTop),
                 .Element = wall, .EnergyType = SurfaceEnergyType.Opaque, .EnergyOpaqueType = SurfaceEnergyOpaqueType.Wall}
             Return result
@@ -533,7 +533,7 @@ Namespace SurfaceDiscovery
             Dim projectedPolyline As Geometry.Polyline = GetProjected(polyline, baseLine)
             If projectedPolyline Is Nothing Then Return Nothing
 
-            Dim result As Surface = New Surface With {.ElementType = opening.OpeningType, .Element = opening, .OuterPolyline = projectedPolyline, .TiltType = SurfaceTiltType.Vertical}
+            Dim result As Surface = New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = opening.OpeningType, .Element = opening, .OuterPolyline = projectedPolyline, .TiltType = SurfaceTiltType.Vertical}
             With result
                 .ShadingCoefficient = opening.ShadingCoefficient
                 .ShadingCoefficientGlassType = opening.ShadingCoefficientGlassType
@@ -656,7 +656,7 @@ Namespace SurfaceDiscovery
                 For Each exposedLine In exposedLines
                     Dim exposedLineOtherSideIntercept As Line = exposedLine.LineIntersection(otherSide, 0.0001)
                     If exposedLineOtherSideIntercept Is Nothing Then Continue For
-                    Dim newSurface = New Surface() With {.Element = wall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
+                    Dim newSurface = New Surface(AddedBy.SurfaceDiscoverer) With {.Element = wall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
                                                          .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(exposedLineOtherSideIntercept, wall.AbsoluteBottom, wall.AbsoluteTop),
                                                          .WallExtraSurface = True}
                     newSurface.SetAngleAndOutVector(surface.AngleRad + Pi)
@@ -680,7 +680,7 @@ Namespace SurfaceDiscovery
                 For Each l In lineSegmentsBetweenWalls
 
                     ' The element is the adjacent wall but the construction type is this wall's.
-                    Dim newSurface = New Surface() With {.Element = adjacentWall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
+                    Dim newSurface = New Surface(AddedBy.SurfaceDiscoverer) With {.Element = adjacentWall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
                                                          .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(l, adjacentWall.AbsoluteBottom, adjacentWall.AbsoluteTop),
                                                          .WallExtraSurface = True}
                     ' Extra surfaces face opposite to this surface. Through WallExtraSurface they
@@ -704,7 +704,7 @@ Namespace SurfaceDiscovery
             Dim newToPoint As Point = newfromPoint.Polar(wall.Angle + Pi, wall.Thickness)
             Dim newLine = New Line(newfromPoint, newToPoint, "")
 
-            Dim newSurface = New Surface() With {.Element = wall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
+            Dim newSurface = New Surface(AddedBy.SurfaceDiscoverer) With {.Element = wall, .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical,
                                                  .OuterPolyline = Geometry.Polyline.GetFaceFromBaseLine(newLine, wall.AbsoluteBottom, wall.AbsoluteTop),
                                                  .WallExtraSurface = True}
             newSurface.SetAngleAndOutVector(surface.AngleRad + Pi)
@@ -736,7 +736,7 @@ Namespace SurfaceDiscovery
                         Function(w) w.GrossPolyline.WithZ(zToMatch))
             ' Wall outlines become horizontal extra surfaces, so the parts of a slab covered by
             ' walls end up ToArchElement.
-            Return candidateWallBases.Select(Function(p) New Surface With {.OuterPolyline = p, .WallExtraSurface = True, .TiltType = SurfaceTiltType.Horizontal})
+            Return candidateWallBases.Select(Function(p) New Surface(AddedBy.SurfaceDiscoverer) With {.OuterPolyline = p, .WallExtraSurface = True, .TiltType = SurfaceTiltType.Horizontal})
         End Function
 
         Private Function GetWallOtherside(wall As Wall, pointOnThisSide As Point) As Line
@@ -790,7 +790,7 @@ Namespace SurfaceDiscovery
             Dim result = intersections.Select(Function(intersection)
                                                   intersection.RemoveSameVertexes(0.001)
                                                   intersection.IsClosed = True
-                                                  Return New Surface With {.ElementType = thisSurface.ElementType,
+                                                  Return New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = thisSurface.ElementType,
                                                              .ContactType = GetContactType(thisSurface, otherSideSurface), .Element = thisSurface.Element, .TiltType = thisSurface.TiltType,
                                                              .OuterPolyline = intersection, .AdjacentSpace = otherSideSurface.Room,
                                                              .InnerPolylines = thisSurface.InnerPolylines.SelectMany(Function(ip) ip.GetIntersections(projection, False, 0.01))}
@@ -814,7 +814,7 @@ Namespace SurfaceDiscovery
             Dim usedPolylines As List(Of Geometry.Polyline) = (From s In surfacesToRemove Select s.OuterPolyline).ToList
 
             Dim remainingPolylines = surface.OuterPolyline.SubtractN(usedPolylines)
-            Dim result As List(Of Surface) = (From r In remainingPolylines Select New Surface() With {
+            Dim result As List(Of Surface) = (From r In remainingPolylines Select New Surface(AddedBy.SurfaceDiscoverer) With {
                                               .ElementType = surface.ElementType, .Element = surface.Element, .TiltType = surface.TiltType, .OuterPolyline = r}).ToList
             result.ForEach(Sub(s)
                                s.SetRoomAndAngle(surface.Room)
@@ -1015,7 +1015,7 @@ Namespace SurfaceDiscovery
             wallBase.Z = roof.AbsoluteBottom
             ' Single throws unless exactly one room carries the roof's name. That exception ends
             ' the run through Discover's handler.
-            Dim surface As Surface = New Surface() With {.OuterPolyline = wallBase, .ElementType = roof.ConstructionType, .Label = roof.Name, .Element = roof, .ContactType = SurfaceContactType.ToAdjacentSpace, .AdjacentSpace = (From r In building.Rooms Where r.Name = roof.Name).Single}
+            Dim surface As Surface = New Surface(AddedBy.SurfaceDiscoverer) With {.OuterPolyline = wallBase, .ElementType = roof.ConstructionType, .Label = roof.Name, .Element = roof, .ContactType = SurfaceContactType.ToAdjacentSpace, .AdjacentSpace = (From r In building.Rooms Where r.Name = roof.Name).Single}
             Return (New List(Of Surface) From {surface}).ToArray
         End Function
 

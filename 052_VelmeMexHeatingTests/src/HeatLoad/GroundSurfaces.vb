@@ -198,7 +198,7 @@ End Class
 
   <TestMethod()> Sub GroundSurfaceBValues()
     Dim floorConstructionType = New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.FromAnalysis}
-    Dim floor = New Surface With {.ElementType = floorConstructionType}
+    Dim floor = New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = floorConstructionType}
     With floor
       ' 10 × 10 floor: B' = A / (0.5 × P) = 100 / (0.5 × 40) = 5.
       .OuterPolyline = New Geometry.Rectangle(10, 10, Geometry.Point.Zero, 0).ToPolyline.WithZ(0)
@@ -215,7 +215,7 @@ End Class
 
   <TestMethod()> Sub GroundSurfaceConstrainedBValues_OutsideBoundaries_2_and_50()
     Dim floorConstructionType = New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.FromAnalysis}
-    Dim floor = New Surface With {.ElementType = floorConstructionType}
+    Dim floor = New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = floorConstructionType}
     With floor
       ' 1000 × 1000 floor: 1,000,000 / (0.5 × 4000) = 500. This is above the upper limit, so the
       ' constrained value is clamped to 50.

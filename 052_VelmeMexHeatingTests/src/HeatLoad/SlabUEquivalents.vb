@@ -32,7 +32,7 @@ Namespace HeatLoad
     ''' </summary>
     Private Function GetTestSurface(ByVal bvalue As Double, ByVal uValue As Double, ByVal elevation As Double) As Surface
         Dim [ctype] As New ConstructionType With {.U_mode_Index = ConstructionType.UmodeIndex.UserDefined, .U = uValue}
-        Dim s As New Surface With {.ElementType = [ctype]}
+        Dim s As New Surface(AddedBy.SurfaceDiscoverer) With {.ElementType = [ctype]}
         With s
             .ContactType = SurfaceContactType.ToGround
             .HeatingType = SurfaceHeatingType.ToGround

@@ -41,7 +41,7 @@ Namespace Elements
                 Return False
             End Get
             Set(value As Boolean)
-                Me._Visible2D = value
+                Me._Visible2D.Value = value
             End Set
         End Property
 
@@ -56,7 +56,7 @@ Namespace Elements
                 Return False
             End Get
             Set(value As Boolean)
-                Me._Visible3D = value
+                Me._Visible3D.Value = value
             End Set
         End Property
 
