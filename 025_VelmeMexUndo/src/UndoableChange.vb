@@ -19,6 +19,11 @@ Imports VelmeMex.TSystem.ComponentModel
         ChangePropertyValue
         ''' <summary>An object moved: its position data changed.</summary>
         DataMove
+        ''' <summary>
+        ''' The zero value a change type holds before it is set, which is AddObject: the copier looks
+        ''' for a queued add of a type under this name.
+        ''' </summary>
+        NotSet = AddObject
         ''' <summary>Other names the callers use: an object added to a list.</summary>
         Addition = AddObject
         AddToList = AddObject

@@ -49,6 +49,12 @@ Public Class Coordinates
     ''' </summary>
     Enum Orientations
         None = -1
+        ''' <summary>
+        ''' Other names of None that the cooling code uses: a surface in the ground, or one whose
+        ''' orientation is not specified, faces no compass direction.
+        ''' </summary>
+        Ground = None
+        Unspecifed = None
         N = 0
         NNE = 1
         NE = 2

@@ -252,7 +252,7 @@ Public NotInheritable Class Copier
                     If [cType] Is Nothing Then
                         ' Skips the add when a change for this same type object is already queued,
                         ' so a type shared by several pasted elements is added only once.
-                        If uchanges.Any(Function(c) c.ChangeType = UndoableChange.ChangeTypes.AddObject AndAlso Object.ReferenceEquals(c.DataObject, DirectCast(serEl, IHasConstructionType).ConstructionType)) = False Then
+                        If uchanges.Any(Function(c) c.ChangeType = UndoableChange.ChangeTypes.NotSet AndAlso Object.ReferenceEquals(c.DataObject, DirectCast(serEl, IHasConstructionType).ConstructionType)) = False Then
                             uchanges.Add(UndoableChange.AddToList(DirectCast(serEl, IHasConstructionType).ConstructionType, Building.ConstructionTypes))
                         End If
                     Else
@@ -262,7 +262,7 @@ Public NotInheritable Class Copier
                 ElseIf TypeOf (serEl) Is Opening Then
                     Dim opentype As Elements.OpeningType = GetOpeningType(Building, references(DirectCast(serEl, Opening).OpeningType).OriginalGuid)
                     If opentype Is Nothing Then
-                        If uchanges.Any(Function(c) c.ChangeType = UndoableChange.ChangeTypes.AddObject AndAlso Object.ReferenceEquals(c.DataObject, DirectCast(serEl, Opening).OpeningType)) = False Then
+                        If uchanges.Any(Function(c) c.ChangeType = UndoableChange.ChangeTypes.NotSet AndAlso Object.ReferenceEquals(c.DataObject, DirectCast(serEl, Opening).OpeningType)) = False Then
                             uchanges.Add(UndoableChange.AddToList(DirectCast(serEl, Opening).OpeningType, Building.OpeningTypes))
                         End If
                     Else

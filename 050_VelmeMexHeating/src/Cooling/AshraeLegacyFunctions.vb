@@ -28,7 +28,7 @@ Public Class AshraeLegacyFunctions
         Dim windowOrientation As Orientations = window.Orientation
         Dim windowAngle As Double = VelmeMex.Geometry.Coordinates.GetAngle(windowOrientation)
 
-        If window.Orientation = Orientations.None Then
+        If window.Orientation = Orientations.Ground Then
             Return New Hourly24Values(0.0)
         Else
 
@@ -231,6 +231,7 @@ Public Class AshraeLegacyFunctions
                 Dim heatGainShad As Double
 
                 heatGainUnshad = SHGFi
+                ' In the unit the SHGFs are kept in (kW/m²), as SHGFi above, so the two terms blend.
                 heatGainShad = room.Project.Location.GetSHGFMinOfMonthAndSolarTime(month, Te_Solar, Units.Power.kWPerM2)
                 Dim shadingSystemCoefficient As Double = window.ShadingCoefficient
 
@@ -261,7 +262,7 @@ Public Class AshraeLegacyFunctions
 
         'If the wall is in ground then they have no orientation
         'Then the heat gain from the wall is 0
-        If wallOrRoof.Orientation = Orientations.None Then
+        If wallOrRoof.Orientation = Orientations.Unspecifed Then
 
             Return New Hourly24Values(qaHourly)
 
