@@ -81,6 +81,10 @@ Partial Public Class PropertiesGrid
 	    ''' <summary>A cell the user clicks to open the editor of the value (a list of accessories, a collection), as Button.</summary>
 	    Link = Button
 	    CollectionEditor = Button
+	    ''' <summary>A value picked from the list the caller gives (a type of the building), its text shown as a link: as Combobox.</summary>
+	    Hyperlink = Combobox
+	    ''' <summary>No inline editor: the cell's button (its ButtonImage) opens the caller's editor, as Button.</summary>
+	    None = Button
 	End Enum
 
 	''' <summary>

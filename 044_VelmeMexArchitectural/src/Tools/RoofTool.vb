@@ -147,7 +147,7 @@ Public Class RoofTool
         list.AddRange({"Name", "OpeningType"})
         proGrid.Initialize(list, True, True)
 
-        proGrid.Properties("OpeningType").SetProperties(SimpleLocalization.L("Opening type", "Τύπος ανοίγματος"), "", "Cat_General", True, "", EditorTypes.ComboBox, False).ComboBoxStyle = ComboBoxStyle.DropDownList
+        proGrid.Properties("OpeningType").SetProperties(SimpleLocalization.L("Opening type", "Τύπος ανοίγματος"), "", "Cat_General", True, "", EditorTypes.Hyperlink, False).ComboBoxStyle = ComboBoxStyle.DropDownList
 
         ' A skylight may sit in a roof or in a slab. The floor comes from the roof when there is
         ' one, otherwise from the slab.
@@ -164,11 +164,11 @@ Public Class RoofTool
         list.AddRange({"Name", "AbsoluteBottom", "SlopeDegrees", "NoOfFaces", "ConstructionType"})
         proGrid.Initialize(list, True, True)
 
-        proGrid.Properties("ConstructionType").SetProperties("", "", "Cat_General", True, "", EditorTypes.ComboBox, False).ComboBoxStyle = ComboBoxStyle.DropDownList
+        proGrid.Properties("ConstructionType").SetProperties("", "", "Cat_General", True, "", EditorTypes.Hyperlink, False).ComboBoxStyle = ComboBoxStyle.DropDownList
 
         ' NoOfFaces has no inline editor. Its button is handled by PropertyGridButtonClicked,
         ' which opens the face editor.
-        proGrid.Properties("NoOfFaces").EditorType = EditorTypes.Button
+        proGrid.Properties("NoOfFaces").EditorType = EditorTypes.None
         proGrid.Properties("NoOfFaces").ButtonImage = Utils.GetImage("Architectural\skeleton_point_16.png")
 
         ' The slope is shown but cannot be edited in the grid.

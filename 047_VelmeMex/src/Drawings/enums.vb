@@ -76,5 +76,11 @@ Public Enum ViewTypes3D
     SketchiesEtoimes = Wireframe
     ShadedEtoimes = Render
     Stylized = Hide
+    ''' <summary>The conceptual style of a single part: drawn with hidden lines removed.</summary>
+    Conceptual = Hide
+    ''' <summary>Seen from the right side.</summary>
+    Right = 20
+    ''' <summary>An exploded view: the parts of a model drawn apart, each face in its own colour.</summary>
+    Exploded = 21
 End Enum
 End Namespace

@@ -829,12 +829,12 @@ Public Class RadiatorModel
         '2)GET KAPAKIA STYLE
         Dim kstyle As CommonSketches.KapakiaStyles = CommonSketches.KapakiaStyles.Faces
 
-        ' Wireframe gets simple flat caps, Assembly gets multicolour, and every other mode gets
+        ' Wireframe gets simple flat caps, Exploded gets multicolour, and every other mode gets
         ' detailed flat.
         Select Case RenderMode
             Case ViewTypes3D.Wireframe
                 kstyle = CommonSketches.KapakiaStyles.Faces
-            Case ViewTypes3D.Assembly
+            Case ViewTypes3D.Exploded
                 kstyle = CommonSketches.KapakiaStyles.MultiColor
             Case Else
                 kstyle = CommonSketches.KapakiaStyles.DetailedFlat

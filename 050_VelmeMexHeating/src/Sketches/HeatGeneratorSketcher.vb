@@ -212,9 +212,9 @@ Namespace Sketches
             ' GetSketch3DWithoutPipeAccessories pass.
             figs3D.AddRange(GetSketch3DWithoutPipeAccessories(document, hGen, selected, True).Figures)
             sketch3d.Figures.AddRange(figs3D)
-            ' Accessories are always drawn rendered and ignore the selection colour.
-            sketch3d.Figures.AddRange(hGen.InletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Render, False, Nothing, Nothing, Nothing))
-            sketch3d.Figures.AddRange(hGen.OutletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Render, False, Nothing, Nothing, Nothing))
+            ' Accessories are always drawn for the Right view and ignore the selection colour.
+            sketch3d.Figures.AddRange(hGen.InletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Right, False, Nothing, Nothing, Nothing))
+            sketch3d.Figures.AddRange(hGen.OutletAccessories.Get3DFigures(document, 0, True, property1.ViewSettings.CylinderResolution, Drawings.ViewTypes3D.Right, False, Nothing, Nothing, Nothing))
             '
             ' Connection arrows when no pipe is attached.
             '

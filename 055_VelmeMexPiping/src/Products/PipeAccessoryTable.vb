@@ -188,16 +188,17 @@ Namespace Products
         End Enum
 
         ''' <summary>
-        ''' Colour of the operating handle; ByElement takes the fluid colour of the element.
+        ''' Colour of the operating handle. None (also named ByElement) gives the handle no colour of
+        ''' its own: the element's colour is used.
         ''' </summary>
         Enum ColorOfHandle
             None = 0
-            Black
-            Blue
-            ByElement
-            Red
-            Undefined
-            Yellow
+            Black = 1
+            Blue = 2
+            ByElement = None
+            Red = 4
+            Undefined = 5
+            Yellow = 6
         End Enum
 
         ''' <summary>

@@ -126,9 +126,9 @@ Public Class RadiatorKitAccessory
     ''' _transformationMatrix, so ConnectOnRadiator must run first. Model must be set.
     ''' </summary>
     Public Overrides Function Get3DFigures(doc As vdDocument, Optional AssemblyView As Boolean = True,
-                                           Optional CurveResolution As Integer = 6, Optional RenderMode As ViewTypes3D = ViewTypes3D.Hidden,
+                                           Optional CurveResolution As Integer = 6, Optional RenderMode As ViewTypes3D = ViewTypes3D.Conceptual,
                                            Optional ThermostaticDetail As PipeAccessoryModel = Nothing, Optional Centers As Double = 0.5D,
-                                           Optional Handle_Color As PipeAccessoryTable.ColorOfHandle = PipeAccessoryTable.ColorOfHandle.None) As List(Of vdFigure)
+                                           Optional Handle_Color As PipeAccessoryTable.ColorOfHandle = PipeAccessoryTable.ColorOfHandle.ByElement) As List(Of vdFigure)
         ' Centers fills the same slot as the port spacing used in ConnectOnRadiator.
         Dim Modeldata As New ModelerExtraData(ThermostaticDetail, Centers)
         Dim AccFigs As List(Of vdFigure) = Model.Modeler.GetAccessoryModel3DFigures(doc, RenderMode, Color.Aquamarine, AssemblyView, CurveResolution, Modeldata)
