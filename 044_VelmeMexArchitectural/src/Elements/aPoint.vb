@@ -177,6 +177,11 @@ Public Class aPoint
         ''' <summary>An extra snap point a tool offers besides the element points (the floor heating tool's layout, wall and tile anchors).</summary>
         AdditionalAnchor = 2003
         SuggestedRoutePoint = 2002
+        ''' <summary>The floor heating tools' own points: a point of a circuit cut, a point placed on a circuit, and a wall's free From and To ends offered as layout anchors.</summary>
+        CutCircuit = 2004
+        PlottedPoint = 2005
+        LeftOffset = 2006
+        RightOffset = 2007
 
         DimensionFromPoint = 2100
         DimensionToPoint = 2101
@@ -204,6 +209,8 @@ Public Class aPoint
         ThermalBridgeFromLineFromPoint = 2503
         ThermalBridgeFromLineToPoint = 2504
         UnderfloorCircuitPipeEntryPoint = 2505
+        ''' <summary>The circuit's entry grip, which the user moves in X and Y along the perimeter.</summary>
+        MoveAlongXY = UnderfloorCircuitPipeEntryPoint
 
 
         ''' <summary>Points of the piping elements, their tags and legends.</summary>

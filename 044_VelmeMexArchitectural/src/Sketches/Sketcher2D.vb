@@ -445,10 +445,21 @@ Namespace Sketches
             Past = 11
             Others = 12
             ShadowOrMarking = 13
-            Selection = 14
             Template = 15
             BothProjections = 16
-            BackgroundFloor = 17
+            ''' <summary>
+            ''' Other names the heating elements use: the pale sketch of a floor drawn behind the active
+            ''' one (shadow, shadow plan, inactive or background floor) is Pale; the selection sketch,
+            ''' drawn red, is Preview; a regular 2-D sketch is Normal.
+            ''' </summary>
+            Selection = Preview
+            BackgroundFloor = Pale
+            InactiveFloor = Pale
+            Shadow = Pale
+            ShadowPlan = Pale
+            Regular2D = Normal
+            ''' <summary>The ports of an element drawn as its grips.</summary>
+            Grips = 20
             ''' <summary>
             ''' Other names the electrical symbols use for the two kinds above: a see-through (x-ray), gray
             ''' or print sketch is Pale, a blueprint, error or move sketch is Preview; their branches colour

@@ -726,7 +726,7 @@ Namespace Elements
 
             ' Ports are added after TransformBy, so the indoor matrix does not move them.
             For Each port In Me.GetConnectionPorts()
-                sk.Figures.AddRange(port.GetSketch2D(Document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Normal))
+                sk.Figures.AddRange(port.GetSketch2D(Document, 0.0175, 0.006, True, True, True, True, Sketcher2D.SketchType.Grips))
             Next
 
             Return sk

@@ -365,7 +365,7 @@ Public Class UFHSlab
 
         ' Checked after the selection colour, so an inactive floor is always drawn light gray,
         ' even when selected.
-        If sketchType = Sketcher2D.SketchType.Pale Then
+        If sketchType = Sketcher2D.SketchType.InactiveFloor Then
             c = Color.LightGray
         End If
 

@@ -2286,7 +2286,7 @@ Namespace Elements
         Private Function GetEntryPointGrip() As aPoint
             ' This requires CircuitPolyline to have at least one vertex. The grip sits midway
             ' between its first and last vertex.
-            Return New aPoint(New Line(CircuitPolyline.Vertexes.First(), CircuitPolyline.Vertexes.Last()).MidPoint, Me, aPoint.PointType.UnderfloorCircuitPipeEntryPoint)
+            Return New aPoint(New Line(CircuitPolyline.Vertexes.First(), CircuitPolyline.Vertexes.Last()).MidPoint, Me, aPoint.PointType.MoveAlongXY)
         End Function
 
         ''' <summary>

@@ -26,12 +26,12 @@ Public Class DXAirConditionerSketcher
     ''' Selection yields no unit figures, only debug boxes.
     ''' </summary>
     Public Function GetSketch2D(document As vdDocument, dxAC As Elements.DXAirConditioner, selected As Boolean,
-               Optional sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Normal) As Architectural.Sketches.Sketch
+               Optional sketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Regular2D) As Architectural.Sketches.Sketch
         Dim sketch As New Architectural.Sketches.Sketch(dxAC)
 
         ' ShadowPlan and Selection always take this branch, even when the legend is visible.
-        If Not (dxAC.IsLegendVisible AndAlso sketchType <> Sketcher2D.SketchType.Pale) _
-            OrElse sketchType = SketchType.Preview Then
+        If Not (dxAC.IsLegendVisible AndAlso sketchType <> Sketcher2D.SketchType.ShadowPlan) _
+            OrElse sketchType = SketchType.Selection Then
             'No Legend
             sketch.Figures.AddRange(GetSketch2DWithoutLegend(document, dxAC, selected, sketchType).Figures)
             SetDrawOrder(sketch.Figures, "012")
@@ -51,7 +51,7 @@ Public Class DXAirConditionerSketcher
                 End If
             End If
 
-        ElseIf dxAC.IsLegendVisible AndAlso sketchType = SketchType.Normal Then
+        ElseIf dxAC.IsLegendVisible AndAlso sketchType = SketchType.Regular2D Then
             sketch.Figures.AddRange(GetSketch2DWithLegend(document, dxAC, selected, sketchType).Figures)
         End If
 
@@ -73,7 +73,7 @@ Public Class DXAirConditionerSketcher
         ' transformed only by their own matrix below.
         sketch.TransformBy(dxAC.ElementMatrix(True))
 
-        If sketchType = SketchType.Preview Then
+        If sketchType = SketchType.Selection Then
             Return sketch
         End If
 
@@ -91,7 +91,7 @@ Public Class DXAirConditionerSketcher
 
         For Each cp In dxAC.GetConnectionPorts
             ' Ports are always drawn as Regular2D, so they keep regular styling in shadow plans.
-            sketch.Figures.AddRange(cp.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, SketchType.Normal))
+            sketch.Figures.AddRange(cp.GetSketch2D(document, 0.0175, 0.006, True, True, True, True, SketchType.Regular2D))
         Next
 
         Return sketch
@@ -150,8 +150,8 @@ Public Class DXAirConditionerSketcher
     ''' color only when legends apply to all objects, otherwise black.
     ''' </summary>
     Private Function GetProperLegendTextColor2D(selected As Boolean, sketchType As Sketcher2D.SketchType, dxAC As Elements.DXAirConditioner) As Color
-        If sketchType = SketchType.Pale Then Return Color.LightGray
-        If sketchType = SketchType.Preview Then Return Color.Red
+        If sketchType = SketchType.ShadowPlan Then Return Color.LightGray
+        If sketchType = SketchType.Selection Then Return Color.Red
         If selected Then Return Color.FromArgb(0, 255, 0)
         Dim returnColor As Color = Color.Black
         'legend area

@@ -29,7 +29,7 @@ Public Class HeatEmitterSketcher
         ' Shadow and Fancy sketches, and elements with a hidden legend, take the plain branch. A
         ' visible legend is drawn only for Regular sketches.
         If (Not (hEmit.IsLegendVisible AndAlso
-                (Not sketchType = Sketcher2D.SketchType.Pale))) OrElse
+                (Not sketchType = Sketcher2D.SketchType.Shadow))) OrElse
                 sketchType = Sketcher2D.SketchType.Preview Then
 
             Dim withoutLegendSketch As Sketch = Me.GetSketch2DWithoutLegend(document, hEmit, selected, sketchType)
@@ -173,7 +173,7 @@ Public Class HeatEmitterSketcher
     Private Function GetProperLegendTextColor2D(ByVal selected As Boolean, ByVal sketchType As Sketcher2D.SketchType, ByVal hEmit As HeatEmitter) As Color
 
         ' Priority is Shadow, then Fancy, then selection, then the element's own colour.
-        If sketchType = Sketcher2D.SketchType.Pale Then
+        If sketchType = Sketcher2D.SketchType.Shadow Then
             Return Color.LightGray
         ElseIf sketchType = Sketcher2D.SketchType.Preview Then
             Return Color.Red

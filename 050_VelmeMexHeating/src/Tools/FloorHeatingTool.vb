@@ -361,19 +361,19 @@ Public Class FloorHeatingTool
 
             ' Free From ends are typed LeftOffset and free To ends RightOffset.
             If DisplaceLeftPlineFromPoint Then
-                Output.Add(New aPoint(Wall.LeftLine.FromPoint, Wall, aPoint.PointType.WallLeftFromPoint))
+                Output.Add(New aPoint(Wall.LeftLine.FromPoint, Wall, aPoint.PointType.LeftOffset))
             End If
 
             If DisplaceLeftPlineToPoint Then
-                Output.Add(New aPoint(Wall.LeftLine.ToPoint, Wall, aPoint.PointType.WallLeftToPoint))
+                Output.Add(New aPoint(Wall.LeftLine.ToPoint, Wall, aPoint.PointType.RightOffset))
             End If
 
             If DisplaceRightPlineFromPoint Then
-                Output.Add(New aPoint(Wall.RightLine.FromPoint, Wall, aPoint.PointType.WallRightFromPoint))
+                Output.Add(New aPoint(Wall.RightLine.FromPoint, Wall, aPoint.PointType.LeftOffset))
             End If
 
             If DisplaceRightPlineToPoint Then
-                Output.Add(New aPoint(Wall.RightLine.ToPoint, Wall, aPoint.PointType.WallRightToPoint))
+                Output.Add(New aPoint(Wall.RightLine.ToPoint, Wall, aPoint.PointType.RightOffset))
             End If
         Next
 

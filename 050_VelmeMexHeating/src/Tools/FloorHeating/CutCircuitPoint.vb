@@ -8,7 +8,7 @@ Namespace Tools.FloorHeating
         Inherits aPoint
 
         Public Sub New(point As VectorDraw.Geometry.gPoint)
-            MyBase.New(point, PointType.Undefined)
+            MyBase.New(point, PointType.CutCircuit)
         End Sub
 
         ''' <summary>

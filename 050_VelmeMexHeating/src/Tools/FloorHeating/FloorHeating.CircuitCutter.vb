@@ -334,7 +334,7 @@ Namespace Tools.FloorHeating
                     }
                     ' Each piece's vertexes are reordered relative to the original circuit's first
                     ' vertex.
-                    Dim pt0 As New aPoint(circuit.CircuitPolyline.Vertexes.First, Nothing, aPoint.PointType.Undefined)
+                    Dim pt0 As New aPoint(circuit.CircuitPolyline.Vertexes.First, Nothing, aPoint.PointType.PlottedPoint)
                     Dim newPart = FloorHeatingTool.GetReorderPolylineVertexes(pt0, poly)
                     Dim c2 As New UnderfloorCircuit(name, pr, circuit.FloorHeatingSystem, newPart, circuit.VA, circuit.PipePattern, circuit.Room, circuit.Floor, circuit.Elevation)
                     c.Changes.Add(UndoableChange.AddToList(c2, project.Building.Elements))
