@@ -5,6 +5,8 @@ Namespace UI
     ''' </summary>
     Public Interface IModelMainPanel
         Inherits Undo.IDataChanger
+        ''' <summary>A models panel also takes the program's actions and key strokes (ProcessKeyStroke).</summary>
+        Inherits WindowsForms.IReceivesActions
 
         ''' <summary>
         ''' Implements AfterModelSelectEvent.

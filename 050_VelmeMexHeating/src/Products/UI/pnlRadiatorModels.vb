@@ -312,7 +312,7 @@ Public Class pnlRadiatorModels
         Heating.Sketches.Util.Update3DDrawing(ActiveModel, vd, HasDrawing, RenderMode, _RadConSettings)
     End Sub
 
-    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IReceivesActions.ProcessKeyStroke
+    Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, KeyCode As Keys) Implements IModelMainPanel.ProcessKeyStroke
 
     End Sub
 
