@@ -48,6 +48,10 @@ Public Class Line
         OverLap = NoExtend
         ''' <summary>Segment against segment taken as lines: the crossing of the two lines, each extended.</summary>
         Segment_Segment_Sub_LineIntersect = ExtendBoth
+        ''' <summary>Only where both segments meet within their ends: as NoExtend.</summary>
+        OnLines = NoExtend
+        ''' <summary>This segment within its ends against the argument taken as a whole line: as ExtendArg.</summary>
+        Segment_Line_LineIntersect = ExtendArg
     End Enum
 
     Public Enum FatteningDirection

@@ -3535,7 +3535,7 @@ Namespace Elements
                 ' Edges are tried in vertex order, with the closing edge last, so the two points
                 ' are the first two crossings by edge index, not by position along the line. i3
                 ' and i4 are those edge indexes. p3 may already be set when False is returned.
-                If Line.Intersects(lP1, lP2, p1, p2, IP, True, Line.IntersectionType.ExtendArg) Then
+                If Line.Intersects(lP1, lP2, p1, p2, IP, True, Line.IntersectionType.Segment_Line_LineIntersect) Then
                     If p3 Is Nothing Then
                         p3 = IP : i3 = i
                     Else

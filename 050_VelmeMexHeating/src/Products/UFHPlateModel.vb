@@ -325,7 +325,7 @@ Public Class UFHPlateModel
                 ' twice and the distance check below drops the second one.
                 If linea Is othreLine Then Continue For
 
-                Dim intersection As List(Of Polyline.IntersectionData) = linea.IntersectionsData(othreLine, Line.IntersectionType.NoExtend)
+                Dim intersection As List(Of Polyline.IntersectionData) = linea.IntersectionsData(othreLine, Line.IntersectionType.OnLines)
                 For Each itx As Polyline.IntersectionData In intersection
                     If AuxJunctions.Count > 0 Then
                         Dim _closest As Point = itx.Point.GetClosest(AuxJunctions)
