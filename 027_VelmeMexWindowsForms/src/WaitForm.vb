@@ -99,6 +99,11 @@ Public Class WaitForm
         Libraries = Books
         ''' <summary>The plain wait image, at 32 x 32 pixels.</summary>
         _32x32 = Wait
+        ''' <summary>The wait image under other names: an arrow with the wait image, a progress wait.</summary>
+        ArrowWait = Wait
+        progress = Wait
+        ''' <summary>Deleting; no picture of its own, as Money or Network.</summary>
+        Delete = GlobeCable + 1
     End Enum
 
     ''' <summary>

@@ -106,5 +106,8 @@ Public Class PopupMenu
         Standard = 2
         Segmented = 3
         SegmentedStateButton = 4
+        ''' <summary>Other names: a drop-down of buttons only, or shown as a popup menu, opens as Standard.</summary>
+        ButtonsOnly = Standard
+        PopupMenuStyle = Standard
     End Enum
 End Class

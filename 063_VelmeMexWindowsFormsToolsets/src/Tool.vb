@@ -125,6 +125,9 @@ Public MustInherit Class Tool
         ''' medium items, with or without their small image, are Normal.
         ''' </summary>
         XLarge = Large
+        ExtraLarge = Large
+        ''' <summary>A wide button, its image with the caption beside it: drawn Large.</summary>
+        Wide = Large
         MediumItem = Normal
         MediumItemSmallImage = Normal
         SmallMedium = Normal

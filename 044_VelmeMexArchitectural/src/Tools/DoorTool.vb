@@ -191,7 +191,7 @@ Namespace Tools
             Dim EditOpeningTypes As New VelmeMex.WindowsForms.Toolsets.Button("EditDoorTypes", title, tooltip,
                                             "architectural\edit_door_32.png",
                                             "architectural\edit_door_32.png",
-                                            VelmeMex.WindowsForms.Toolsets.Tool.ToolSize.Large, "", True, True)
+                                            VelmeMex.WindowsForms.Toolsets.Tool.ToolSize.ExtraLarge, "", True, True)
             OpeningTypeGrp.AddTool(EditOpeningTypes)
 
             ' Tag
@@ -243,7 +243,7 @@ Namespace Tools
             Dim EditOpeningTypes As New VelmeMex.WindowsForms.Toolsets.Button("EditDoorTypes", _Strings.LocalizedString("EditOpeningTypes"), _Strings.LocalizedString("EditOpeningTypes_Tooltip"),
                                             "architectural\edit_door_32.png",
                                             "architectural\edit_door_32.png",
-                                            VelmeMex.WindowsForms.Toolsets.Tool.ToolSize.Large, "", True, True)
+                                            VelmeMex.WindowsForms.Toolsets.Tool.ToolSize.ExtraLarge, "", True, True)
             OpeningTypeGrp.AddTool(EditOpeningTypes)
 
             Return _Toolset

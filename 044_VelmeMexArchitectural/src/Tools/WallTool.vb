@@ -315,7 +315,7 @@ Namespace Tools
         Private Sub AddCompositeWallTools(groupWall As RibbonGroup)
             Dim popTypes As New PopupMenu("WallType", "", SimpleLocalization.L("Simple wall", "Απλός τοίχος"), "Architectural\simple-wall-32.png", "Architectural\simple-wall-32.png")
             ' Shown as buttons only; the popup caption is empty and the icon carries the meaning.
-            popTypes.Style = PopupMenu.DropDownStyle.Standard
+            popTypes.Style = PopupMenu.DropDownStyle.ButtonsOnly
             popTypes.Tools.Add(New OptionButton("WallTypeSimple", SimpleLocalization.L("Simple wall", "Απλός τοίχος"), String.Empty, "Architectural\simple-wall-32.png", "Architectural\simple-wall-32.png", "WallType", Tool.ToolSize.Default))
             popTypes.Tools.Add(New OptionButton("WallTypeComposite", SimpleLocalization.L("Composite wall", "Σύνθετος τοίχος"), String.Empty, "Architectural\composite-wall-32.png", "Architectural\composite-wall-32.png", "WallType", Tool.ToolSize.Default))
             groupWall.AddTool(popTypes)

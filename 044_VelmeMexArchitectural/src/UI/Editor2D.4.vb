@@ -63,7 +63,7 @@ Namespace UI
             grpGeometries.AddTool(select_tool)
 
             Dim popupZoomTool As New PopupMenu("ZoomTool", "", _Strings.LocalizedString("ZoomExtends"), "Drawings\zoom_extends_16.png", "", Tool.ToolSize.Medium)
-            popupZoomTool.Style = PopupMenu.DropDownStyle.Standard
+            popupZoomTool.Style = PopupMenu.DropDownStyle.PopupMenuStyle
             popupZoomTool.Tools.Add(New OptionButton("ZoomExtends", _Strings.LocalizedString("ZoomExtends"), "", "Drawings\zoom_extends_16.png", "", "ZoomTools"))
             popupZoomTool.Tools.Add(New OptionButton("ZoomWindow", _Strings.LocalizedString("ZoomWindow"), "", "Drawings\zoom_window_16.png", "", "ZoomTools"))
             popupZoomTool.Tools.Add(New OptionButton("ZoomIn", _Strings.LocalizedString("ZoomIn"), "", "Drawings\zoom-in-16.png", "", "ZoomTools"))
@@ -85,7 +85,7 @@ Namespace UI
             grpGeometries.AddTool(New StateButton("DimensionTool", "", _Strings.LocalizedString("Dimension"), "Architectural\dimension_16.png", "Architectural\dimension_16.png", Tool.ToolSize.Medium))
 
             Dim popupGeomTool As New PopupMenu("GeometryTool", "", _Strings.LocalizedString("Rectangle"), "Architectural\rect_16.png", "", Tool.ToolSize.Medium)
-            popupGeomTool.Style = PopupMenu.DropDownStyle.Standard
+            popupGeomTool.Style = PopupMenu.DropDownStyle.PopupMenuStyle
 
             popupGeomTool.Tools.Add(New OptionButton("RectangleTool", _Strings.LocalizedString("Rectangle"), "", "Architectural\rect_16.png", "Architectural\rect_16.png", "GeomTools", Tool.ToolSize.Small, "", Nothing, True))
             popupGeomTool.Tools.Add(New OptionButton("PolylineTool", _Strings.LocalizedString("Polyline"), "", "Architectural\pline_16.png", "Architectural\pline_16.png", "GeomTools"))

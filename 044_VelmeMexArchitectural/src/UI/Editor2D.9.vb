@@ -228,7 +228,7 @@ Partial Public NotInheritable Class Editor2D
 
     _Container.Cursor = Cursors.WaitCursor
     Dim waitForm As New WaitForm(_Strings.LocalizedString("ImportingBuilding"),
-                                 _Strings.LocalizedString("ImportingBuilding"), WaitForm.WaitImages.Wait, 0)
+                                 _Strings.LocalizedString("ImportingBuilding"), WaitForm.WaitImages.ArrowWait, 0)
     ' The wait form is not shown under unit tests, so no window appears during a test run.
     If Not UnitTestsUtil.InUnitTests Then
       waitForm.Show()

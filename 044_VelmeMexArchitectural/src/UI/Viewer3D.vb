@@ -1492,7 +1492,7 @@ Namespace UI
         End Sub
 
         Public Sub ResketchAfterViewTypeChange(Optional CurveResolutionChanged As Boolean = False)
-            Dim wf = New Global.VelmeMex.WindowsForms.WaitForm(_Strings.LocalizedString("Resketching"), _Strings.LocalizedString("Resketching"), Global.VelmeMex.WindowsForms.WaitForm.WaitImages.Wait, 0)
+            Dim wf = New Global.VelmeMex.WindowsForms.WaitForm(_Strings.LocalizedString("Resketching"), _Strings.LocalizedString("Resketching"), Global.VelmeMex.WindowsForms.WaitForm.WaitImages.Delete, 0)
             wf.Show()
 
             ' A change of curve resolution only affects curved elements, so the full rebuild is

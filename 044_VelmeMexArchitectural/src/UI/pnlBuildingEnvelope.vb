@@ -62,11 +62,11 @@ Public Class pnlBuildingEnvelope
             ' tools.
             If _MyToolSet Is Nothing Then
                 Dim tg As New RibbonGroup("Building Data", _Controls.GetString("GroupBuildingData"))
-                Dim tbProjectConstructionTypes As New OptionButton("PanelViewConstructionTypes", _Controls.GetString("ToolPanelViewConstructionTypes"), _Controls.GetString("ToolTipPanelViewConstructionTypes"), "ConstructionTypes/construction_type_16c.png", "ConstructionTypes/construction_type_32i.png", "PanelViewMode", Tool.ToolSize.Large)
+                Dim tbProjectConstructionTypes As New OptionButton("PanelViewConstructionTypes", _Controls.GetString("ToolPanelViewConstructionTypes"), _Controls.GetString("ToolTipPanelViewConstructionTypes"), "ConstructionTypes/construction_type_16c.png", "ConstructionTypes/construction_type_32i.png", "PanelViewMode", Tool.ToolSize.Wide)
                 ' The Tag holds the panel this button shows. UpdateMyToolset reads it back to
                 ' switch panels.
                 tbProjectConstructionTypes.Tag = _pnlProjectConstructionTypes : tg.AddTool(tbProjectConstructionTypes)
-                Dim tbOpeningTypes As New OptionButton("PanelViewOpeningTypes", _Controls.GetString("ToolPanelViewOpeningTypes"), _Controls.GetString("ToolTipPanelViewOpeningTypes"), "Openings/window_16.png", "Openings/opening_32.png", "PanelViewMode", Tool.ToolSize.Large, , , False)
+                Dim tbOpeningTypes As New OptionButton("PanelViewOpeningTypes", _Controls.GetString("ToolPanelViewOpeningTypes"), _Controls.GetString("ToolTipPanelViewOpeningTypes"), "Openings/window_16.png", "Openings/opening_32.png", "PanelViewMode", Tool.ToolSize.Wide, , , False)
                 tbOpeningTypes.Tag = _pnlOpeningTypes : tg.AddTool(tbOpeningTypes)
                 _MyToolSet = Toolset.GetToolset("TabBuildingEnvelope", _Controls.GetString("BuildingEnvelope"), "", {tg})
             End If

@@ -190,7 +190,7 @@ Public Class pnlBuildingModel
     ''' resketched and the 2D document is redrawn. The 3D view is resketched in both cases.
     ''' </summary>
     Private Sub ResketchAll(Optional reCreateSketches As Boolean = False)
-        Dim frm As New Global.VelmeMex.WindowsForms.WaitForm(_Strings.LocalizedString("Resketching"), _Strings.LocalizedString("Resketching"), Global.VelmeMex.WindowsForms.WaitForm.WaitImages.Wait)
+        Dim frm As New Global.VelmeMex.WindowsForms.WaitForm(_Strings.LocalizedString("Resketching"), _Strings.LocalizedString("Resketching"), Global.VelmeMex.WindowsForms.WaitForm.WaitImages.progress)
         frm.Show()
         If _Viewer3D IsNot Nothing Then
             _Viewer3D.SketchAll(True)
