@@ -14,10 +14,12 @@ Public Class TBoolean
                    Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.BooleanCombo,
                    Optional Format As String = "YesNo",
                    Optional ResourceFile As String = "",
-                   Optional AllowDBNull As Boolean = False)
+                   Optional AllowDBNull As Boolean = False,
+                   Optional showInProperties As Boolean = False)
         Me.Value = value
         Me.Serialize = serialize
         Me.AllowDBNull = AllowDBNull
+        Me.ShowInProperties = showInProperties
 
         ' The range is fixed at 0 to 1 with step 1, one step per state. The Boolean becomes
         ' the schema default, so True and False wrappers get separate cached schemas.
@@ -26,6 +28,11 @@ Public Class TBoolean
     End Sub
 
     Public Property Serialize As Boolean Implements ISerializableType.Serialize
+
+    ''' <summary>
+    ''' True for a flag the user sets among the element's properties (the snap settings' flags).
+    ''' </summary>
+    Public ReadOnly Property ShowInProperties As Boolean
 
     Public Property SerializedValue As Object Implements ISerializableType.SerializedValue
         Get

@@ -47,11 +47,13 @@ Public Class TDouble
                    Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.NumericUpDown,
                    Optional DisplayZeroValues As Boolean = False,
                    Optional ResourceFile As String = "",
-                   Optional CanBeNull As Boolean = False)
+                   Optional CanBeNull As Boolean = False,
+                   Optional IsLibraryFieldLater As Boolean = False)
 
         Me.Value = value
         Me.Serialize = serialize
         Me.CanBeNull = CanBeNull
+        Me.IsLibraryFieldLater = IsLibraryFieldLater
 
         ' Create the schema Info portion
         Me.SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, , Category, PropertyType, DisplayZeroValues, ResourceFile)
@@ -59,6 +61,11 @@ Public Class TDouble
     End Sub
 
     Public Property Serialize As Boolean Implements ISerializableType.Serialize
+
+    ''' <summary>
+    ''' True for a value that is kept with the element now and is to come from a library later.
+    ''' </summary>
+    Public ReadOnly Property IsLibraryFieldLater As Boolean
 
     Public Property SerializedValue As Object Implements ISerializableType.SerializedValue
         Get

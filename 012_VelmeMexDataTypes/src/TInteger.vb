@@ -25,12 +25,15 @@ Public Class TInteger
                    Optional PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.NumericUpDown,
                    Optional ResourceFile As String = "",
                    Optional IsReadOnly As Boolean = False,
-                   Optional CanBeNull As Boolean = False)
+                   Optional CanBeNull As Boolean = False,
+                   Optional eAccess As eAccess = eAccess.Public)
 
 
         Me.Value = value
         Me.Serialize = serialize
         Me.CanBeNull = CanBeNull
+        ' An internal value is the program's own: its schema is of the Internal kind.
+        If eAccess = DataTypes.eAccess.Internal Then PropertyType = SchemaInfo.PropType.Internal
 
 
         ' Create the schema Info portion

@@ -12,9 +12,9 @@ Namespace Elements
 
 		Private _SnapToGrid As New TBoolean(False, True)
 		Private _SnapToRulers As New TBoolean(True, True)
-		Private _Ortho As New TBoolean(False)
-		Private _SnapToFloorplan As New TBoolean(True)
-		Private _SnapToObjects As New TBoolean(True)
+		Private _Ortho As New TBoolean(False, showInProperties:=True)
+		Private _SnapToFloorplan As New TBoolean(True, showInProperties:=True)
+		Private _SnapToObjects As New TBoolean(True, showInProperties:=True)
 		''' <summary>
 		''' Only the step passes serializable:=False; the five flags leave that argument at its
 		''' default. The default step is 0.01.

@@ -79,13 +79,13 @@ Public Class ThermalBridge
 
     Private _Room As New ObjectReference 'Only for surface
     Private _Surface As New ObjectReference 'Only for surface
-    Private _AddedBy As New TInteger(0, PropertyType:=SchemaInfo.PropType.Undefined)
-    Private _ContactType As New TInteger(10, PropertyType:=SchemaInfo.PropType.Undefined)
-    Private _UserSpecifiedLength As New TDouble()
-    Private _TopBeforeRoof As New TDouble()
+    Private _AddedBy As New TInteger(0, eAccess:=eAccess.Internal)
+    Private _ContactType As New TInteger(10, eAccess:=eAccess.Internal)
+    Private _UserSpecifiedLength As New TDouble(IsLibraryFieldLater:=True)
+    Private _TopBeforeRoof As New TDouble(IsLibraryFieldLater:=True)
 
 
-    Private _Bi As New TDouble()
+    Private _Bi As New TDouble(IsLibraryFieldLater:=True)
 
 
     <LocalizedNamesAttribute("Description", "Περιγραφή"), PropertyCategoryAttribute(PropertyCategory.General)>
