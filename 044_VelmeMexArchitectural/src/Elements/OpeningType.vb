@@ -101,7 +101,7 @@ Namespace Elements
         ''' assigning another instance's guid makes the two compare equal.
         ''' </summary>
         Private _guid As Guid = System.Guid.NewGuid
-        Public Property guid As Guid Implements DataTypes.ISerializable.guid
+        Public Property guid As Guid Implements IDLibItem.guid
             Get
                 Return _guid
             End Get

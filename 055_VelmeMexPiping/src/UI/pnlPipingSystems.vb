@@ -94,7 +94,7 @@ Public Class pnlPipingSystems
         UpdateControls()
     End Sub
 
-    Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
+    Public ReadOnly Property ResxFiles As List(Of String) Implements INeedsResources.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Me.Name)
         End Get
