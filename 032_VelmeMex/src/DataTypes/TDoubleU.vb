@@ -107,7 +107,9 @@ Namespace DataTypes
     End Class
     Public Class TDoubleU
         Implements ISerializableType, IHasSchemaInfo, IHasUnit
-        Public Sub New(Optional ByVal value As Double = 0, Optional ByVal unit As Integer = -1, Optional ByVal symbol As String = "", Optional ByVal Format As String = "", Optional Min As Object = Decimal.MinValue, Optional Max As Object = Decimal.MaxValue, Optional Increment As Object = 1, Optional ByVal OldFieldName As String = "", Optional ByVal Comments As String = "", Optional ByVal serialize As Boolean = True, Optional ByVal Category As String = "", Optional ByVal PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.Setup, Optional DisplayZeroValues As Boolean = False, Optional ResourceFile As String = "")
+        Public Sub New(Optional ByVal value As Double = 0, Optional ByVal unit As Integer = -1, Optional ByVal symbol As String = "", Optional ByVal Format As String = "", Optional Min As Object = Decimal.MinValue, Optional Max As Object = Decimal.MaxValue, Optional Increment As Object = 1, Optional ByVal OldFieldName As String = "", Optional ByVal Comments As String = "", Optional ByVal serialize As Boolean = True, Optional ByVal Category As String = "", Optional ByVal PropertyType As SchemaInfo.PropType = SchemaInfo.PropType.Setup, Optional DisplayZeroValues As Boolean = False, Optional ResourceFile As String = "", Optional showInProperties As Boolean = False, Optional IsLibraryFieldLater As Boolean = False)
+            Me.ShowInProperties = showInProperties
+            Me.IsLibraryFieldLater = IsLibraryFieldLater
             ' Both units start at -1 while Value is assigned, so the setter cannot copy a stale
             ' unit. The real unit is applied afterwards. A unit of -1 means no unit, and UnitText
             ' returns "".
@@ -120,6 +122,12 @@ Namespace DataTypes
             ViewUnit = unit
             SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, False, Category, PropertyType, DisplayZeroValues, ResourceFile)
         End Sub
+        ''' <summary>
+        ''' True for a value the user sets among the element's properties (the snap step), and for a
+        ''' value kept with the element now that is to come from a library later.
+        ''' </summary>
+        Public ReadOnly Property ShowInProperties As Boolean
+        Public ReadOnly Property IsLibraryFieldLater As Boolean
         Private _value As Double
         Public Property Serialize As Boolean Implements ISerializableType.Serialize
         Public Property SerializedValue As Object Implements ISerializableType.SerializedValue

@@ -19,7 +19,7 @@ Namespace Elements
 		''' Only the step passes serializable:=False; the five flags leave that argument at its
 		''' default. The default step is 0.01.
 		''' </summary>
-		Private _SnapStep As New TDoubleU(0.01, serialize:=False)
+		Private _SnapStep As New TDoubleU(0.01, showInProperties:=True, serialize:=False)
 
 		''' <summary>
 		''' Each new instance gets a fresh identifier, and the guid setter lets a loaded instance

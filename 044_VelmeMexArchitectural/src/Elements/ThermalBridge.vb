@@ -73,7 +73,7 @@ Public Class ThermalBridge
     ''' <summary>
     ''' The default is 0.01 and values are limited to the range -100 to 100.
     ''' </summary>
-    Private _psi As New TDoubleU(0.01, Global.VelmeMex.Units.LinearThermalTransmittance.watt_per_m_k, , "N3", -100, 100, 0.01)
+    Private _psi As New TDoubleU(0.01, Global.VelmeMex.Units.LinearThermalTransmittance.watt_per_m_k, , "N3", -100, 100, 0.01, IsLibraryFieldLater:=True)
     Private _FromLine As New Line, _ToLine As New Line
     Private _AttachedToElement As New ObjectReference
 
