@@ -3534,6 +3534,20 @@ Public Class Units
 	End Function
 
 	''' <summary>
+	''' The unit the products' dimensions are given in: mm, as ConvertDimensionsToLength takes them
+	''' for metric lengths.
+	''' </summary>
+	Public Shared ReadOnly Property DimensionsUnit As Integer = Dimensions.mm
+
+	''' <summary>
+	''' How many of a dimensions unit make one metre: 1000 for mm, 39.37 for inch. Example: 100 /
+	''' MultiplierToMeter(mm) is 0.1 m.
+	''' </summary>
+	Public Shared Function MultiplierToMeter(ByVal dimensionsUnit As Integer) As Double
+		Return 1000.0 / UnitConverter.ConvertDimensions(1, dimensionsUnit, Dimensions.mm)
+	End Function
+
+	''' <summary>
 	''' "Base" here means the category's metric default, not the internal base of the Convert*
 	''' functions: Energy goes to joule and Power to watt. Where GetDefaultUnit has no metric
 	''' entry it gives 0, and the value comes back unchanged.

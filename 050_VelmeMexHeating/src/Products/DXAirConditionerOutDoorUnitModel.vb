@@ -516,16 +516,16 @@ Namespace Products
             vdPLine3.Label = "012"
             newFigures.Add(vdPLine3)
 
-            Dim DH As Double = Units.ConvertDimensionsToLength(100, Length.meter) ' 10cm
+            Dim DH As Double = 100 / Units.MultiplierToMeter(Units.DimensionsUnit) ' 10cm
             ' The arrow starts DH/2 beyond a distance of D1/2 below the location point, so its
             ' base sits clear of a body of depth D1 laid around that point.
             Dim pExitAirArrowBasePoint As Geometry.Point = pLocationPoint0.PolarDown(D1 / 2 + DH / 2)
-            Dim ExitArrowlen As Double = Units.ConvertDimensionsToLength(200, Length.meter) ' 20cm
+            Dim ExitArrowlen As Double = 200 / Units.MultiplierToMeter(Units.DimensionsUnit) ' 20cm
 
             Dim pExitAirArrowPLine As Polyline = CommonSketches.GetExitAirArrowPolyline(pExitAirArrowBasePoint, ExitArrowlen,
-                                                                               Units.ConvertDimensionsToLength(0.05, Length.meter),
-                                                                               Units.ConvertDimensionsToLength(0.1, Length.meter),
-                                                                               Units.ConvertDimensionsToLength(0.1, Length.meter))
+                                                                               0.05 / Units.MultiplierToMeter(Units.DimensionsUnit),
+                                                                               0.1 / Units.MultiplierToMeter(Units.DimensionsUnit),
+                                                                               0.1 / Units.MultiplierToMeter(Units.DimensionsUnit))
 
             Dim vdExitAirArrowPLine As VectorDraw.Professional.vdFigures.vdPolyline = pExitAirArrowPLine.ToVdPolyline(Document,
                                                                                         penColor,
