@@ -1205,7 +1205,7 @@ Public Class ElectricalProject
     ''' needs this bound raised with it, or files below the new version are not sent for
     ''' upgrade.
     ''' </summary>
-    Public Overrides Function ProjectNeedsUpgrade(version As Version) As Boolean
+    Public Overrides Function ProjectNeedsUpgrade(version As Version) As Boolean Implements IProjectWithProducts.ProjectNeedsUpgrade
         If version < New Version(1, 0, 1, 5) Then
             Return True
         Else

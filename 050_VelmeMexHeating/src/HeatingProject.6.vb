@@ -124,7 +124,7 @@ Partial Public Class HeatingProject
         Return If(a.ContainsKey(category), a(category), Nothing)
     End Function
 
-    Public Overrides Function ProjectNeedsUpgrade(version As System.Version) As Boolean
+    Public Overrides Function ProjectNeedsUpgrade(version As System.Version) As Boolean Implements IProjectWithProducts.ProjectNeedsUpgrade
         ' Only an older version needs an upgrade; an equal or newer version returns False.
         If version < Application.Current.ProjectSchemaVersion Then
             Return True

@@ -16,4 +16,9 @@ Public Interface IProjectWithProducts
 
     ReadOnly Property Units As Units
 
+    ''' <summary>
+    ''' True when a project saved by the given program version must be upgraded on opening.
+    ''' </summary>
+    Function ProjectNeedsUpgrade(version As Version) As Boolean
+
 End Interface
