@@ -33,6 +33,12 @@ Public Class frmSelectLibProducts
     SelectTables
     SelectTable
     SelectModel
+    ''' <summary>
+    ''' Other names of SelectModel: one model picked while a system is compiled (a floor heating
+    ''' system's tube), or by the library's administrator; the callers then read SelectedModel.
+    ''' </summary>
+    Compilation = SelectModel
+    DBAdmin = SelectModel
   End Enum
   Private _Mode As Modes
 

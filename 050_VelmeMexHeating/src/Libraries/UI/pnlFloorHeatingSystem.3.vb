@@ -347,7 +347,7 @@ Namespace Libraries.UI
 
             ' The form is created on first use with the units current at that time, and later
             ' Units changes do not reach it.
-            If _frmSelectPipeFromLibrary Is Nothing Then _frmSelectPipeFromLibrary = New VelmeMex.Products.UI.frmSelectLibProducts(_Units, VelmeMex.Products.UI.frmSelectLibProducts.Modes.SelectModel, Applications.Application.Current.Language, VelmeMex.Products.Categories.FlexiblePipes)
+            If _frmSelectPipeFromLibrary Is Nothing Then _frmSelectPipeFromLibrary = New VelmeMex.Products.UI.frmSelectLibProducts(_Units, VelmeMex.Products.UI.frmSelectLibProducts.Modes.Compilation, Applications.Application.Current.Language, VelmeMex.Products.Categories.FlexiblePipes)
             ' Returns Nothing when the dialog is cancelled or no model is picked.
             If _frmSelectPipeFromLibrary.ShowDialog(CurrentFSystem.TubeModel, Nothing) = DialogResult.OK AndAlso _frmSelectPipeFromLibrary.SelectedModel IsNot Nothing Then
                 Return _frmSelectPipeFromLibrary.SelectedModel

@@ -681,7 +681,7 @@ Public Class pnlLibFloorHeatingSystems
     ''' </summary>
     Private Sub btnSelectTube_Click(sender As System.Object, e As System.EventArgs) Handles btnSelectTube.Click
         If _frmSelect Is Nothing Then
-            _frmSelect = New VelmeMex.Products.UI.frmSelectLibProducts(_Units, VelmeMex.Products.UI.frmSelectLibProducts.Modes.SelectModel, Applications.Application.Current.Language, Categories.HeatingPipes)
+            _frmSelect = New VelmeMex.Products.UI.frmSelectLibProducts(_Units, VelmeMex.Products.UI.frmSelectLibProducts.Modes.DBAdmin, Applications.Application.Current.Language, Categories.HeatingPipes)
         End If
         If _frmSelect.ShowDialog(Nothing, Nothing) = DialogResult.OK Then
             If _frmSelect.SelectedModel IsNot Nothing Then
