@@ -54,6 +54,20 @@ Namespace Tests
             Assert.IsNotNull(materials(1).LibMaterialDetails)
         End Sub
 
+        <TestMethod()> Public Sub InverterBoardCarriesNoMoreThanTheInvertersOutputCurrent()
+            ' As the ribbon's "Inverter" adds it: the library's default inverter model gives its AC
+            ' board's load, whose current stays within the model's own maximum AC output current,
+            ' and the board's feeder takes a protective device from the switchgear library.
+            Dim project As New ElectricalProject("Job PV", ElectricalStandard.HD384, "")
+            Dim inverter As New Inverter(project.ElectricalSettings, Nothing, "INV1", "Inverter INV1")
+            inverter.InternalPinakas.CalculatekWAndIncomerCable()
+            inverter.InternalPinakas.CalculateCircuits(True)
+            inverter.InternalPinakas.CalculateMaterials()
+            Assert.IsTrue(inverter.InternalPinakas.Ib > 0 AndAlso inverter.InternalPinakas.Ib <= inverter.Model.I_AC_max, $"Ib = {inverter.InternalPinakas.Ib} A")
+            Dim feeder As Circuit = inverter.InternalPinakas.MainBusbar.BusBarElements(0)
+            Assert.IsNotNull(feeder.Materials(0).LibMaterialDetails)
+        End Sub
+
         <TestMethod()> Public Sub CircuitCableSizedWithVoltageDropIEC60364()
             Dim project As New ElectricalProject("Job E25", ElectricalStandard.IEC60364, "")
             Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
