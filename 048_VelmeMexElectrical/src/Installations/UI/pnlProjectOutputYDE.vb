@@ -197,9 +197,24 @@ Partial Public Class pnlProjectOutputYDE
         nodeFolderYDE.Nodes.Add(GetSinglelineDiagramsNodes(CheckedSwitchBoards))
         nodeFolderYDE.Nodes.Add(GetFloorPlansNodes)
 
+        Dim projectReports = GetProjectReports(_Project, _Document, CheckedSwitchBoards)
+        If projectReports.Any Then
+            Dim nodeFolderProject = Treeview.GetTreeNode("Folder-ProjectReports", Strings("ReportsTreeProjectReports"), "Folder", Nothing)
+            nodeFolderProject.Nodes.AddRange(projectReports.Select(Function(s) GetSectionTreenode(s)).ToArray)
+            ReportsTree.Nodes.Add(nodeFolderProject)
+        End If
+
         ReportsTree.CheckBoxes = True
         ReportsTree.ExpandAll()
     End Sub
+
+    ''' <summary>
+    ''' The sections of the project's own reports, in a folder after the YDE folder; none here.
+    ''' Called while the base constructor runs, so it works only on what it is handed.
+    ''' </summary>
+    Protected Overridable Function GetProjectReports(project As ElectricalProject, document As VelmeMex.Documents.Document, pinakes As ExtendedList(Of Elements.Pinakas)) As List(Of Section)
+        Return New List(Of Section)
+    End Function
 
     Private Function GetFakelosYDENodes() As TreeNode
         Dim nodeFolder = Treeview.GetTreeNode("Folder-Root", "Φάκελος ΥΔΕ", "Folder", Nothing)
