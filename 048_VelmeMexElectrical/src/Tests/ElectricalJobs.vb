@@ -217,6 +217,24 @@ Namespace Tests
             Assert.IsNotNull(reports)
         End Sub
 
+        <TestMethod()> Public Sub ReportsTabProducesTheVoltageDropDrawings()
+            ' The Reports tab as the program makes it offers the project's own reports; the
+            ' voltage-drop section, checked and produced as PDF, holds each checked board's drawing.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, project.ElectricalSettings))
+            Dim reports As New UI.pnlProjectOutput(project)
+            Dim node = reports.ReportsTree.Nodes("Folder-ProjectReports").Nodes("VoltageDrop")
+            node.Checked = True
+            Dim file = IO.Path.GetFullPath($"{IO.Path.GetFileNameWithoutExtension(project.FileName)} - Φάκελος ΥΔΕ")
+            reports.Action("producepdf")
+            Dim pages = CType(node.Tag, Documents.Section).Content.Elements.OfType(Of Documents.PDFPage).ToList
+            Assert.AreEqual(1, pages.Count)
+            Assert.IsTrue(IO.File.ReadAllText(pages(0).Filepath).StartsWith("%PDF"))
+            Assert.IsTrue(New IO.FileInfo(file).Length > 0)
+            IO.File.Delete(file)
+        End Sub
+
         <TestMethod()> Public Sub BoardMaterialIsActiveForTheMaterialTools()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
