@@ -220,7 +220,7 @@ Namespace Tests
         <TestMethod()> Public Sub ReportsTabProducesTheVoltageDropDrawings()
             ' The Reports tab as the program makes it offers the project's own reports; the
             ' voltage-drop section, checked and produced as PDF, holds each checked board's drawing.
-            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim project As New ElectricalProject("Job reports", ElectricalStandard.IEC60364, "")
             Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, project.ElectricalSettings))
             Dim reports As New UI.pnlProjectOutput(project)
