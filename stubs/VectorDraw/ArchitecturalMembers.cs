@@ -332,8 +332,8 @@ namespace VectorDraw.Professional.vdObjects
 
         /// <summary>
         /// Prints the print window (the layout's extents when none) on the printer, fitted to the
-        /// page's margins. A PrinterName that is a .pdf file name writes that PDF instead, on the
-        /// chosen paper. False when no printer could print it.
+        /// page's margins, on the chosen paper. A PrinterName that is a .pdf file name writes that
+        /// PDF instead. False when no printer could print it.
         /// </summary>
         public bool PrintOut()
         {
@@ -352,6 +352,9 @@ namespace VectorDraw.Professional.vdObjects
                     if (!string.IsNullOrEmpty(PrinterName)) pd.PrinterSettings.PrinterName = PrinterName;
                     if (!pd.PrinterSettings.IsValid) return false;
                     pd.DefaultPageSettings.Landscape = LandScape;
+                    // The chosen paper ("A3", or "A3 (297 x 420 mm)" as the PDF sizes are named), when the printer has it.
+                    var paper = pd.PrinterSettings.PaperSizes.Cast<System.Drawing.Printing.PaperSize>().FirstOrDefault(p => PaperName == p.PaperName || PaperName.StartsWith(p.PaperName + " (", StringComparison.Ordinal));
+                    if (paper != null) pd.DefaultPageSettings.PaperSize = paper;
                     pd.PrintPage += (s, e) =>
                     {
                         if (box != null && !box.IsEmpty)
