@@ -116,8 +116,31 @@ Namespace Elements
         Private _PrototypeNearestU As New TDouble(0, , "N3", , , , , , , "Cat_TransferFunction")
         Private _PrototypeDataSource As New TString("", True, , , "Cat_TransferFunction")
         Private _WALL_CN As New TDouble(0, "ΣCn", "N6", , , , , , , "Cat_TransferFunction")
-        Private _WALL_B As TDouble() = Enumerable.Range(0, 7).Select(Function(i) New TDouble(0, "b" & i, "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")).ToArray
-        Private _WALL_D As TDouble() = Enumerable.Range(0, 7).Select(Function(i) New TDouble(0, "d" & i, "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")).ToArray
+        Private _WALL_B0 As New TDouble(0, "b0", "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")
+        Private _WALL_B1 As New TDouble(0, "b1", "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")
+        Private _WALL_B2 As New TDouble(0, "b2", "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")
+        Private _WALL_B3 As New TDouble(0, "b3", "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")
+        Private _WALL_B4 As New TDouble(0, "b4", "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")
+        Private _WALL_B5 As New TDouble(0, "b5", "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")
+        Private _WALL_B6 As New TDouble(0, "b6", "N8", , , , , , , "Cat_TransferFunctionCoefficients_b")
+        Private _WALL_D0 As New TDouble(0, "d0", "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")
+        Private _WALL_D1 As New TDouble(0, "d1", "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")
+        Private _WALL_D2 As New TDouble(0, "d2", "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")
+        Private _WALL_D3 As New TDouble(0, "d3", "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")
+        Private _WALL_D4 As New TDouble(0, "d4", "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")
+        Private _WALL_D5 As New TDouble(0, "d5", "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")
+        Private _WALL_D6 As New TDouble(0, "d6", "N8", , , , , , , "Cat_TransferFunctionCoefficients_d")
+        ' One field a coefficient, as the serializer writes fields only; the arrays read them in order.
+        Private ReadOnly Property _WALL_B As TDouble()
+            Get
+                Return {_WALL_B0, _WALL_B1, _WALL_B2, _WALL_B3, _WALL_B4, _WALL_B5, _WALL_B6}
+            End Get
+        End Property
+        Private ReadOnly Property _WALL_D As TDouble()
+            Get
+                Return {_WALL_D0, _WALL_D1, _WALL_D2, _WALL_D3, _WALL_D4, _WALL_D5, _WALL_D6}
+            End Get
+        End Property
 
         Private _errInfo As ErrorInfo = New ErrorInfo(Me)
 #End Region
