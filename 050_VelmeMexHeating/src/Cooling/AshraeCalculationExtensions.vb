@@ -61,9 +61,9 @@ Namespace Cooling
                     result = found.HourlyValues.Array(room.HourSpace - 1)
                 End If
             End If
-            ' Stored hourly values are taken as kW and converted to the requested unit. The zero
-            ' fallback converts to zero in any unit.
-            Return UnitConverter.ConvertPower(result, Units.Power.kW, nUnitP)
+            ' Stored hourly values are in W, as the room's RSH they add up to, and are converted to
+            ' the requested unit. The zero fallback converts to zero in any unit.
+            Return UnitConverter.ConvertPower(result, Units.Power.Watt, nUnitP)
         End Function
         ''' <summary>
         ''' Combines every load group of one room for one month into one sequence of hourly
@@ -601,7 +601,7 @@ Namespace Cooling
                     result = found.HourlyValues.Array(hr - 1)
                 End If
             End If
-            Return UnitConverter.ConvertPower(result, Units.Power.kW, nUnitp)
+            Return UnitConverter.ConvertPower(result, Units.Power.Watt, nUnitp)
         End Function
 
         ''' <summary>
@@ -676,7 +676,7 @@ Namespace Cooling
                               flat.RSH,
                               flat.Coil
                               )
-            Dim PeakLoadInDisplUnits As Double = UnitConverter.ConvertPower(peakLoad, nUnitP, Units.Power.kW)
+            Dim PeakLoadInDisplUnits As Double = UnitConverter.ConvertPower(peakLoad, nUnitP, Units.Power.Watt)
             Dim key As Component.Key = If(loadtype = CoolingLoadType.SpaceLoad,
                                           Component.Key.CL_TOTAL2_SENSIBLE,
                                           Component.Key.CL_TOTAL4_COIL
