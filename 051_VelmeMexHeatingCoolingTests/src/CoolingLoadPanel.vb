@@ -337,4 +337,30 @@ Public Class CoolingLoadPanel
        {"Infiltration", Function(r) r.Infiltration.Count},
        {"Ventilation", Function(r) r.Ventilation.Count}
    }
+    <TestMethod>
+    Public Sub ExteriorWalls_CoolingLoad()
+        ' A room inside four exterior walls of the template's wall type, whose transfer-function
+        ' coefficients come from its nearest prototype. Their heat gain follows the day's sol-air
+        ' temperatures (a wall without its b coefficients gives the same value every hour), and
+        ' Qwall is their cooling load at the room's peak hour, in the W the RSH is given in.
+        ClickWallTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickRoomTool()
+        Click(5, 5)
+        ' The program builds the weather profiles (outdoor air, SHGF, sol-air) on New and Open;
+        ' the test bed does not.
+        prjh.CreateWeatherFileIfNeccessary()
+        ' Showing the heat-load tab finds the room's surfaces.
+        ClickHeatLoadRibbonTab()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim room = prjh.Rooms().Single
+        Dim atPeakMonth = room.CoolingCalculationResults.Where(Function(c) c.Month = room.MonthSpace)
+        Dim gain = atPeakMonth.Single(Function(c) c.Key = Component.Key.HG_WALLS).HourlyValues.Array
+        Assert.IsTrue(gain.Average > 0 AndAlso gain.Max - gain.Min > 1, String.Join("; ", gain))
+        Dim load = atPeakMonth.Single(Function(c) c.Key = Component.Key.CL_WALLS).HourlyValues.Array
+        Assert.AreEqual(load(room.HourSpace - 1), room.QWALL, 0.001)
+        Assert.IsTrue(room.QWALL > 0 AndAlso room.QWALL < room.RSH, $"Qwall {room.QWALL}, RSH {room.RSH}")
+    End Sub
+
 End Class
