@@ -127,6 +127,7 @@ Partial Public Class XGrid
     ''' Constructor for UltraGrid with Infragistics Styling, for a grid of one band of the given kind.
     ''' </summary>
     ''' <param name="kind">WithOpenEditWindow: a click on a cell selects its row, which the owner edits in its own window</param>
+    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
     Public Sub New(ByVal grid As UltraGrid,
               ByVal gridMode As Infragistics.Grids.GridMode,
               ByVal language As String,
