@@ -12,6 +12,7 @@ Public Class XMLSerializer
 
     Private Shared writer As XmlWriter
     Private Shared _referencedObjects As Dictionary(Of String, ISerializable)
+    Private Shared _writtenObjects As HashSet(Of String)
 
     Public Shared Function SerializeToXml(ByVal fileName As String,
                                           ByVal rootObject As ISerializable) As Boolean
@@ -22,6 +23,7 @@ Public Class XMLSerializer
         ' Reset on every call, so ReferencedObjects only describes the most recent
         ' serialization.
         _referencedObjects = New Dictionary(Of String, ISerializable)
+        _writtenObjects = New HashSet(Of String)
 
         writer = XmlWriter.Create(fileName, New XmlWriterSettings() With {.Indent = True})
         ' Passing True writes standalone="yes", which IsVelmeMexSerialized requires on the
@@ -36,6 +38,7 @@ Public Class XMLSerializer
 
     Public Shared Function Serialize(ByVal rootObject As ISerializable) As String
         _referencedObjects = New Dictionary(Of String, ISerializable)
+        _writtenObjects = New HashSet(Of String)
 
         Dim builder As StringBuilder = New StringBuilder()
         writer = XmlWriter.Create(builder, New XmlWriterSettings() With {.Indent = True})
@@ -49,6 +52,7 @@ Public Class XMLSerializer
 
     Public Shared Function Serialize(ByVal list As IEnumerable(Of ISerializable)) As String
         _referencedObjects = New Dictionary(Of String, ISerializable)
+        _writtenObjects = New HashSet(Of String)
 
         Dim builder As StringBuilder = New StringBuilder()
         writer = XmlWriter.Create(builder, New XmlWriterSettings() With {.Indent = True})
@@ -74,6 +78,7 @@ Public Class XMLSerializer
         writer.WriteAttributeString("type", o.GetType.FullName)
         ' The guid is always the first child, ahead of the fields.
         WriteGuid(o.guid.ToString())
+        _writtenObjects.Add(o.guid.ToString.ToLowerInvariant)
 
         Dim fields As Tuple(Of String, Object)() = GetSerializableFields(o)
         For Each field As Tuple(Of String, Object) In fields
@@ -240,9 +245,15 @@ Public Class XMLSerializer
         End Select
     End Function
 
+    ''' <summary>
+    ''' The objects the last serialization refers to by guid alone. An object it also writes in full
+    ''' is left out, so that a reader of the text links to the object it reads back (a pasted group's
+    ''' links point inside the pasted copy).
+    ''' </summary>
     Public Shared ReadOnly Property ReferencedObjects As Dictionary(Of String, ISerializable)
         Get
-            Return _referencedObjects
+            If _referencedObjects Is Nothing Then Return Nothing
+            Return _referencedObjects.Where(Function(r) Not _writtenObjects.Contains(r.Key)).ToDictionary(Function(r) r.Key, Function(r) r.Value)
         End Get
     End Property
 

@@ -35,6 +35,18 @@ Namespace Tests
             End Try
         End Sub
 
+        <TestMethod>
+        Public Sub ListReadAgainstReferencedObjects_LinksInsideWhatItReads()
+            Dim room As New RoundTripRoom With {.Name = "Σαλόνι"}
+            room.Walls.Add(New RoundTripWall With {.Name = "North"})
+            room.MainWall = room.Walls(0)
+
+            Dim text = XMLSerializer.Serialize(New List(Of ISerializable) From {room})
+            Dim read = CType(New XMLDeserializer().DeserializeAsList(Of ISerializable)(text, XMLSerializer.ReferencedObjects)(0), RoundTripRoom)
+
+            Assert.AreSame(read.Walls(0), read.MainWall)
+        End Sub
+
     End Class
 
     Public Class RoundTripRoom
