@@ -9,9 +9,9 @@ Namespace Elements
 Public Class Legend
     Inherits Element
 
-    Private _TopLeft As New Point
-    Private _Scale As New TDouble(1, , "N3", 0.001, 1000, 0.1, , , True, "Cat_Appearance")
-    Private _Title As New TString("", True, , , "Cat_Text")
+    Protected _TopLeft As New Point
+    Protected _Scale As New TDouble(1, , "N3", 0.001, 1000, 0.1, , , True, "Cat_Appearance")
+    Protected _Title As New TString("", True, , , "Cat_Text")
 
     Public Sub New()
     End Sub
