@@ -457,6 +457,7 @@ namespace VectorDraw.Professional.vdFigures
         public gPoint InsertionPoint { get { return InsPoint; } set { InsPoint = value; } }
         public override gPoints GetDefinitionPoints() { return new gPoints { InsPoint }; }
         public override void Transformby(Matrix m) { m.TransformRefPt(InsPoint); }
+        public override vdFigure CloneFigure() { var p = (vdPoint)base.CloneFigure(); p.InsPoint = new gPoint(InsPoint); return p; }
     }
 
     /// <summary>A face of three or four corners (a triangle repeats its third corner).</summary>
@@ -578,6 +579,7 @@ namespace VectorDraw.Professional.vdFigures
             m.TransformRefPt(InsertionPoint); m.TransformRefPt(b); m.TransformRefPt(d);
             Rotation = InsertionPoint.GetAngle(b); Width = InsertionPoint.Distance3D(b); Height = InsertionPoint.Distance3D(d);
         }
+        public override vdFigure CloneFigure() { var r = (vdRect)base.CloneFigure(); r.InsertionPoint = new gPoint(InsertionPoint); return r; }
     }
 
     /// <summary>An instance of a block at InsertionPoint, scaled and rotated.</summary>
@@ -631,6 +633,7 @@ namespace VectorDraw.Professional.vdFigures
             foreach (vdFigure f in Block.Entities) { var c = f.CloneFigure(); c.Transformby(m); res.AddItem(c); }
             return res;
         }
+        public override vdFigure CloneFigure() { var i = (vdInsert)base.CloneFigure(); i.InsertionPoint = new gPoint(InsertionPoint); return i; }
     }
 
     [Serializable]
@@ -681,6 +684,7 @@ namespace VectorDraw.Professional.vdFigures
         }
         public override gPoints GetDefinitionPoints() { return new gPoints { DefPoint1, DefPoint2, LinePosition }; }
         public override void Transformby(Matrix m) { m.TransformRefPt(DefPoint1); m.TransformRefPt(DefPoint2); m.TransformRefPt(LinePosition); }
+        public override vdFigure CloneFigure() { var d = (vdDimension)base.CloneFigure(); d.DefPoint1 = new gPoint(DefPoint1); d.DefPoint2 = new gPoint(DefPoint2); d.LinePosition = new gPoint(LinePosition); return d; }
     }
 
     /// <summary>A raster image placed at InsertionPoint.</summary>
@@ -706,6 +710,7 @@ namespace VectorDraw.Professional.vdFigures
             m.TransformRefPt(InsertionPoint); m.TransformRefPt(b); m.TransformRefPt(d);
             Rotation = InsertionPoint.GetAngle(b); Width = InsertionPoint.Distance3D(b); Height = InsertionPoint.Distance3D(d);
         }
+        public override vdFigure CloneFigure() { var i = (vdImage)base.CloneFigure(); i.InsertionPoint = new gPoint(InsertionPoint); return i; }
     }
 
 }
