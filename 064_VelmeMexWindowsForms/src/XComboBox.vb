@@ -109,7 +109,7 @@ Public Class XComboBox
         ' comes from NameAttribute.
         If pi.PropertyType.IsEnum Then
             Try
-                Dim [enum] As System.Enum = pi.GetValue(source)
+                Dim [enum] As System.Enum = pi.GetValue(obj)
                 Dim enumList = TSystem.Enumeration.GetAllEnumValues([enum]).Cast(Of System.Enum)()
 
                 _ComboBox.Items.Clear()

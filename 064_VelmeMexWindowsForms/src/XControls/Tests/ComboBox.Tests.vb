@@ -1,0 +1,24 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.WindowsForms.XControls
+
+Namespace XControls.Tests
+<TestClass()> Public Class ComboBox
+
+    ''' <summary>
+    ''' A combo bound to a nested enum property lists every value of that enum.
+    ''' </summary>
+    <TestMethod()> Public Sub NestedEnumPropertyFillsItems()
+
+        Dim combo As New System.Windows.Forms.ComboBox
+        combo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        combo.Tag = "object=MyObj property=MyProperty.MyProperty"
+
+        Dim obj As New ObjWithProperty(Of ObjWithProperty(Of DayOfWeek))(New ObjWithProperty(Of DayOfWeek)(DayOfWeek.Monday))
+
+        Dim xCombo As New XComboBox(combo)
+        xCombo.Datasource = obj
+        Assert.AreEqual(7, combo.Items.Count)
+    End Sub
+
+End Class
+End Namespace
