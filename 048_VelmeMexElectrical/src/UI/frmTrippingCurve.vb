@@ -1,3 +1,4 @@
+Imports Infragistics.Win.UltraWinTabControl
 Imports VelmeMex.Drawings.Charts
 Imports VelmeMex.Electrical.Elements
 Imports VelmeMex.Undo
@@ -111,7 +112,20 @@ Namespace UI
         Private Sub frmTrippingCurve_Load(sender As Object, e As EventArgs) Handles Me.Load
             Dim key As String = TabKeys(CInt(_InitialTab))
             If TabStrip.Tabs.Exists(key) Then TabStrip.SelectedTab = TabStrip.Tabs(key)
+            ShowPanelOfTab(TabStrip.SelectedTab)
             DrawChart()
+        End Sub
+
+        ''' <summary>Each tab shows its own panel (the tab's Tag); the other panels are hidden.</summary>
+        Private Sub ShowPanelOfTab(tab As UltraTab)
+            If tab Is Nothing Then Return
+            For Each pnl As Control In SplitContainer1.Panel1.Controls
+                pnl.Visible = pnl Is tab.Tag
+            Next
+        End Sub
+
+        Private Sub TabStrip_SelectedTabChanged(sender As Object, e As SelectedTabChangedEventArgs) Handles TabStrip.SelectedTabChanged
+            ShowPanelOfTab(e.Tab)
         End Sub
 
         Private Sub frmTrippingCurve_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
