@@ -6,10 +6,11 @@ Imports VelmeMex.TSystem.ComponentModel
 ''' The absorbed-power tables of a project: the load criticality groups (normal, essential,
 ''' critical) with their installed and absorbed power, and the sizing drawn from them, that is the
 ''' transformer (all loads), the capacitor bank (reactive power from cosφ1 to the target cosφ2),
-''' the diesel generator (essential and critical loads) and the UPS (critical loads).
-''' Installed power and number of loads of each group are taken from the final circuits of the
-''' project's boards whose load has that criticality; absorbed power is installed power × ks, and
-''' kVA is kW / cosφ (LoadCriticality.CalculateAbsorbedkW).
+''' the diesel generator (essential loads) and the UPS (critical loads).
+''' Installed power, number of loads and mean cosφ of each group are taken from the final circuits
+''' of the project's boards whose load has that criticality, whenever the groups or the totals are
+''' read; absorbed power is installed power × ks, and kVA is kW / cosφ
+''' (LoadCriticality.CalculateAbsorbedkW).
 ''' </summary>
 Public Class AbsorbedPower
     Implements ISerializable
@@ -69,6 +70,7 @@ Public Class AbsorbedPower
 #Region " Load criticalities "
     Public Property LoadCriticalities As TList(Of LoadCriticality)
         Get
+            Calculate_kW_And_KVA()
             Return _LoadCriticalities
         End Get
         Set(value As TList(Of LoadCriticality))
@@ -80,6 +82,7 @@ Public Class AbsorbedPower
     ''' The groups of one criticality, in list order; an empty list when there is none.
     ''' </summary>
     Public Function GetCriticalities(criticality As LoadCriticality.LoadCriticalities) As List(Of LoadCriticality)
+        Calculate_kW_And_KVA()
         Return _LoadCriticalities.Where(Function(lc) lc.Criticality = criticality).ToList
     End Function
 
@@ -104,11 +107,12 @@ Public Class AbsorbedPower
     End Function
 
     ''' <summary>
-    ''' Takes each group's number of loads and installed kW from its circuits, then its absorbed
-    ''' kW and kVA. A group without circuits gets 0. The totals below are sums over the groups, so
-    ''' they follow at once.
+    ''' Takes each group's number of loads, installed kW and mean cosφ (ΣP / Σ(P / cosφ)) from its
+    ''' circuits, then its absorbed kW and kVA. A group without circuits gets 0 loads and keeps its
+    ''' cosφ. The totals below are sums over the groups, recalculated when read.
     ''' </summary>
     Public Sub Calculate_kW_And_KVA()
+        If _LoadCriticalities Is Nothing Then Return
         If Project Is Nothing Then
             For Each lc As LoadCriticality In _LoadCriticalities
                 lc.CalculateAbsorbedkW()
@@ -121,6 +125,8 @@ Public Class AbsorbedPower
             If perCriticality.TryGetValue(lc, circuits) Then
                 lc.NoOfLoads = circuits.Count
                 lc.InstalledKW = circuits.Sum(Function(c) c.Load.kW)
+                Dim kVA As Double = circuits.Sum(Function(c) If(c.Load.CosF > 0, c.Load.kW / c.Load.CosF, c.Load.kW))
+                If kVA > 0 Then lc.MeancosF = lc.InstalledKW / kVA
             Else
                 lc.NoOfLoads = 0
                 lc.InstalledKW = 0
@@ -130,13 +136,12 @@ Public Class AbsorbedPower
     End Sub
 
     Private Function SumOf(selector As Func(Of LoadCriticality, Double), ParamArray criticalities As LoadCriticality.LoadCriticalities()) As Double
+        Calculate_kW_And_KVA()
         Return _LoadCriticalities.Where(Function(lc) criticalities.Contains(lc.Criticality)).Sum(selector)
     End Function
 
     Private Shared ReadOnly AllLoads As LoadCriticality.LoadCriticalities() =
         {LoadCriticality.LoadCriticalities.Normal_Loads, LoadCriticality.LoadCriticalities.Essential_Loads, LoadCriticality.LoadCriticalities.Critical_Loads}
-    Private Shared ReadOnly GeneratorLoads As LoadCriticality.LoadCriticalities() =
-        {LoadCriticality.LoadCriticalities.Essential_Loads, LoadCriticality.LoadCriticalities.Critical_Loads}
 #End Region
 
 #Region " Transformer (all loads) "
@@ -211,20 +216,20 @@ Public Class AbsorbedPower
     End Property
 #End Region
 
-#Region " Diesel generator (essential and critical loads) "
+#Region " Diesel generator (essential loads) "
     Public ReadOnly Property DieselInstalledKW As Double
         Get
-            Return SumOf(Function(lc) lc.InstalledKW, GeneratorLoads)
+            Return SumOf(Function(lc) lc.InstalledKW, LoadCriticality.LoadCriticalities.Essential_Loads)
         End Get
     End Property
     Public ReadOnly Property DieselAbsorbedKW As Double
         Get
-            Return SumOf(Function(lc) lc.AbsorbedKW, GeneratorLoads)
+            Return SumOf(Function(lc) lc.AbsorbedKW, LoadCriticality.LoadCriticalities.Essential_Loads)
         End Get
     End Property
     Public ReadOnly Property DieselAbsorbedKVA As Double
         Get
-            Return SumOf(Function(lc) lc.AbsorbedKVA, GeneratorLoads)
+            Return SumOf(Function(lc) lc.AbsorbedKVA, LoadCriticality.LoadCriticalities.Essential_Loads)
         End Get
     End Property
     Public Property DieselEfficiency As Double

@@ -1,0 +1,56 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Electrical.Elements
+Imports VelmeMex.Electrical.Libraries
+
+Namespace Tests
+
+    Partial Public Class ElectricalJobs
+
+        ''' <summary>
+        ''' The shipped B-curve MCB 16 A trips within the conventional hour at 1.45 In and between
+        ''' 1 s and 60 s at 2.55 In (IEC 60898-1).
+        ''' </summary>
+        <TestMethod()> Public Sub LibraryMcbTripsWithinTheStandardBand()
+            Dim group = Characteristics.SharedLib.Groups.First(Function(g) g.DeviceType = CharacteristicsGroup.DeviceTypes.MCB_Curve_B)
+            Dim device = group.GetDevice(16)
+            Dim t = device.TrippingTime(1.45 * 16)
+            Assert.IsTrue(t.A > 0 AndAlso t.B <= 3600.001, $"{t.A} - {t.B} s")
+            t = device.TrippingTime(2.55 * 16)
+            Assert.AreEqual(1.0, t.A, 0.001)
+            Assert.AreEqual(60.0, t.B, 0.001)
+        End Sub
+
+        ''' <summary>Each tab of the tripping-curve form shows its own panel only.</summary>
+        <TestMethod()> Public Sub TrippingCurveTabShowsItsPanel()
+            Dim project As New ElectricalProject("Job curves", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            Using frm As New UI.frmTrippingCurve(circuit, circuit.OvercurrentMaterial, project.ElectricalSettings, 0)
+                frm.Show()
+                frm.TabStrip.SelectedTab = frm.TabStrip.Tabs("tabCPC")
+                Assert.IsTrue(frm.pnlEarthFault.Visible)
+                Assert.IsFalse(frm.pnlDiscrimination.Visible)
+                Assert.IsFalse(frm.pnlOverloadProtection.Visible)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The absorbed power of a load group follows its circuits as soon as it is read: 2 kW at
+        ''' cosφ 0.8 give 2 kW and 2.5 kVA. The generator totals only the essential loads it lists.
+        ''' </summary>
+        <TestMethod()> Public Sub AbsorbedPowerFollowsTheCircuits()
+            Dim project As New ElectricalProject("Job absorbed power", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Load.Criticality = project.AbsorbedPower.GetCriticalities(LoadCriticality.LoadCriticalities.Normal_Loads)(0)
+            circuit.Load.kW = 2
+            circuit.Load.CosF = 0.8
+            Assert.AreEqual(2.0, project.AbsorbedPower.AbsorbedKW, 0.001)
+            Assert.AreEqual(2.5, project.AbsorbedPower.AbsorbedKVA, 0.001)
+            circuit.Load.Criticality = project.AbsorbedPower.GetCriticalities(LoadCriticality.LoadCriticalities.Critical_Loads)(0)
+            Assert.AreEqual(0.0, project.AbsorbedPower.DieselAbsorbedKW)
+        End Sub
+    End Class
+End Namespace
