@@ -52,5 +52,16 @@ Namespace Tests
             circuit.Load.Criticality = project.AbsorbedPower.GetCriticalities(LoadCriticality.LoadCriticalities.Critical_Loads)(0)
             Assert.AreEqual(0.0, project.AbsorbedPower.DieselAbsorbedKW)
         End Sub
+
+        ''' <summary>
+        ''' The switchgear library keeps its dummy material in a category of its own, so that the
+        ''' low-voltage materials are not hidden with it from a user who cannot edit the library.
+        ''' </summary>
+        <TestMethod()> Public Sub SwitchgearLibraryHidesOnlyTheDummy()
+            Dim library = SwitchgearMaterials.SharedLib()
+            Assert.IsNotNull(library.LowVoltageDummy)
+            Dim hidden = library.MaterialCategories.Where(Function(c) c.IsDummy).SelectMany(Function(c) c.SubCategories).SelectMany(Function(s) s.Materials)
+            Assert.IsTrue(hidden.All(Function(m) m.IsDummy))
+        End Sub
     End Class
 End Namespace
