@@ -53,6 +53,17 @@ Namespace Tests
             Assert.AreEqual(0.0, project.AbsorbedPower.DieselAbsorbedKW)
         End Sub
 
+        ''' <summary>The incomer view shows its board's incomer cable: length and currents.</summary>
+        <TestMethod()> Public Sub IncomerViewShowsTheIncomerCable()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            board.IncomerCable.Length = 25
+            Dim incomer As New UI.pnlIncomer(dist)
+            incomer.UpdateControls()
+            Assert.AreEqual(25D, incomer.TextCableLength.Value)
+            StringAssert.StartsWith(incomer.LabelIncomer_Ib.Text, "Ib=")
+        End Sub
+
         ''' <summary>
         ''' The switchgear library keeps its dummy material in a category of its own, so that the
         ''' low-voltage materials are not hidden with it from a user who cannot edit the library.
