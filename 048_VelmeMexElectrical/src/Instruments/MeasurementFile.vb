@@ -54,16 +54,19 @@ Namespace Instruments
 
         Private _MeasurementGroups As New TList(Of MeasurementGroup)
         ''' <summary>
-        ''' UnDefined returns the file's own list, so adding to it changes the file. Any other type
-        ''' returns a new filtered list, and changes to it are not kept.
+        ''' The list the readers add their groups to and walk, whatever type they name: the file's
+        ''' own list, so every group added is kept; each group's GroupType tells the tests apart.
         ''' </summary>
-        ''' <summary>The groups of one type (all groups for UnDefined), as MeasurementGroups gives them.</summary>
         Default Public ReadOnly Property Groups(GroupType As Electrical.Elements.Measurement.Types) As IList(Of MeasurementGroup)
             Get
-                Return MeasurementGroups(GroupType)
+                Return _MeasurementGroups
             End Get
         End Property
 
+        ''' <summary>
+        ''' UnDefined returns the file's own list, so adding to it changes the file. Any other type
+        ''' returns a new filtered list, and changes to it are not kept.
+        ''' </summary>
         Public ReadOnly Property MeasurementGroups(Optional GroupTypeFilter As Electrical.Elements.Measurement.Types = Electrical.Elements.Measurement.Types.UnDefined) As IList(Of MeasurementGroup)
             Get
                 If GroupTypeFilter = Electrical.Elements.Measurement.Types.UnDefined Then Return _MeasurementGroups

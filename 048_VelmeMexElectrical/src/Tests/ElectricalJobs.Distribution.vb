@@ -74,5 +74,12 @@ Namespace Tests
             Dim hidden = library.MaterialCategories.Where(Function(c) c.IsDummy).SelectMany(Function(c) c.SubCategories).SelectMany(Function(s) s.Materials)
             Assert.IsTrue(hidden.All(Function(m) m.IsDummy))
         End Sub
+
+        ''' <summary>A group an instrument reader adds under a test type stays in its file.</summary>
+        <TestMethod()> Public Sub MeasurementFileKeepsTheGroupsReadersAdd()
+            Dim file As New Instruments.MeasurementFile("Benning", "readings.txt")
+            file(Measurement.Types.Voltage).Add(New Instruments.MeasurementGroup(Measurement.Types.Riso))
+            Assert.AreEqual(1, file.MeasurementGroups().Count)
+        End Sub
     End Class
 End Namespace
