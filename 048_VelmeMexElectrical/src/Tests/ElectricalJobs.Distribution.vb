@@ -81,5 +81,21 @@ Namespace Tests
             file(Measurement.Types.Voltage).Add(New Instruments.MeasurementGroup(Measurement.Types.Riso))
             Assert.AreEqual(1, file.MeasurementGroups().Count)
         End Sub
+
+        ''' <summary>The readings of a loaded instrument file reach the circuit a group names.</summary>
+        <TestMethod()> Public Sub LoadedReadingsReachTheCircuitTheyName()
+            Dim project As New ElectricalProject("Job readings", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            Dim file As New Instruments.MeasurementFile("Fluke", "readings.csv")
+            Dim zloop As New Instruments.MeasurementGroup(Measurement.Types.ZLoop) With {.Aux1 = board.ShortName, .Aux2 = circuit.SingleLineNoFinal}
+            zloop.Measurements.Add(New Instruments.Measurement("Z", 0.45, "Ohm"))
+            file(Measurement.Types.ZLoop).Add(zloop)
+            Using panel As New Installations.UI.pnlInspectionProtocol(project)
+                Call New Undo.Command(panel.ReadingChanges(file, Nothing), "").Execute()
+            End Using
+            Assert.AreEqual(0.45, circuit.Measurement.Zs, 0.0001)
+        End Sub
     End Class
 End Namespace

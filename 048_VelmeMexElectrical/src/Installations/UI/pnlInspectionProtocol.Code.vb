@@ -59,10 +59,13 @@ Namespace Installations.UI
 #Region " Tree and grids "
         Private Sub MyTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles MyTree.AfterSelect
             ' The circuits of the board, its incomer first; other nodes show none.
+            ' A board shows its circuits over the protocol's tabs; any other node shows the tabs.
             If ActivePinakas Is Nothing Then
                 GridCircuits.DataSource = Nothing
+                tbcInspectionProtocol.BringToFront()
             Else
                 GridCircuits.DataSource = ActivePinakas.AllCircuitsPlusIncomer
+                GridCircuits.BringToFront()
             End If
             GridMeasurements.DataSource = Nothing
             RaiseEvent SetHistoryCheckPoint()
@@ -91,11 +94,17 @@ Namespace Installations.UI
             End If
         End Sub
 
+        ''' <summary>A circuit's Measurement cell is the button that reads its readings from a file.</summary>
+        Private Sub GridCircuits_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles GridCircuits.InitializeLayout
+            If e.Layout.Bands(0).Columns.Exists("Measurement") Then e.Layout.Bands(0).Columns("Measurement").Style = ColumnStyle.Button
+        End Sub
+
         ''' <summary>The cell button of a circuit reads its measurements from an instrument file.</summary>
         Private Sub GridCircuits_ClickCellButton(sender As Object, e As CellEventArgs) Handles GridCircuits.ClickCellButton
-            If TryCast(e.Cell.Row.ListObject, Circuit) Is Nothing Then Return
+            Dim c = TryCast(e.Cell.Row.ListObject, Circuit)
+            If c Is Nothing Then Return
             GridCircuits.ActiveRow = e.Cell.Row
-            LoadMeasurementFile()
+            LoadMeasurementFile(c)
         End Sub
 
         Private Sub GridMeasurements_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles GridMeasurements.InitializeLayout
@@ -109,22 +118,77 @@ Namespace Installations.UI
 
 #Region " Measurements "
         Private Sub ButtonLoad_Click(sender As Object, e As EventArgs) Handles ButtonLoad.Click
-            LoadMeasurementFile()
+            LoadMeasurementFile(Nothing)
         End Sub
 
         ''' <summary>
-        ''' Reads an instrument's measurement file and keeps it with the protocol, as one undoable
-        ''' change.
+        ''' Reads an instrument's measurement file and keeps it with the protocol, and puts its
+        ''' readings into the circuits, as one undoable change: a group whose extra fields name a
+        ''' board's circuit ("DB1.3", or "DB1" and "3") goes to that circuit, the others to the
+        ''' circuit the file was loaded for (Nothing: none).
         ''' </summary>
-        Private Sub LoadMeasurementFile()
+        Friend Sub LoadMeasurementFile(forCircuit As Circuit)
             Dim frm As New Instruments.UI.frmInstrumentMeasurement(Application.Current.Folders.MyDocumentsFolder, "")
             If frm.ShowDialog = DialogResult.OK AndAlso frm.Measurement IsNot Nothing Then
-                Dim cmd As New Command(UndoableChange.AddToList(frm.Measurement, _Project.InspectionProtocol.MeasurementFiles), "MeasurementFile")
+                Dim changes As New List(Of UndoableChange) From {UndoableChange.AddToList(frm.Measurement, _Project.InspectionProtocol.MeasurementFiles)}
+                changes.AddRange(ReadingChanges(frm.Measurement, forCircuit))
+                Dim cmd As New Command(changes, "MeasurementFile")
                 cmd.Execute()
                 RaiseEvent DataChanged(cmd, Me)
                 GridCircuits.Rows.Refresh(RefreshRow.FireInitializeRow)
+                GridCircuits_AfterRowActivate(GridCircuits, EventArgs.Empty)
             End If
         End Sub
+
+        ''' <summary>
+        ''' The changes that put a file's readings into the measurements of the circuits its groups
+        ''' are for: insulation R into Riso (the first reading of a circuit with, a second without),
+        ''' loop impedance Z into Zs (Ik when the file gives no Z: the protocol takes one of the
+        ''' two), line impedance Z into ZLine, an RCD's trip current (I, Id) and touch voltage (Ut,
+        ''' Uc) into Imess and Vmess. Zero readings are left out.
+        ''' </summary>
+        Friend Function ReadingChanges(file As Instruments.MeasurementFile, forCircuit As Circuit) As List(Of UndoableChange)
+            Dim changes As New List(Of UndoableChange)
+            Dim risoTaken As New HashSet(Of Circuit)
+            For Each g As Instruments.MeasurementGroup In file.MeasurementGroups()
+                Dim c As Circuit = If(NamedCircuit(g), forCircuit)
+                If c Is Nothing Then Continue For
+                Dim take = Sub(prop As String, value As Double)
+                               If value <> 0 Then changes.Add(New UndoableChange(c.Measurement, prop, value))
+                           End Sub
+                Select Case g.GroupType
+                    Case Measurement.Types.Riso
+                        take(If(risoTaken.Add(c), "RisoWith", "RisoWithout"), Reading(g, "R"))
+                    Case Measurement.Types.ZLoop
+                        Dim z As Double = Reading(g, "Z")
+                        If z <> 0 Then take("Zs", z) Else take("Ik", Reading(g, "Ik"))
+                    Case Measurement.Types.ZLINE
+                        take("ZLine", Reading(g, "Z"))
+                    Case Measurement.Types.RCD_all, Measurement.Types.RCD_trip_current, Measurement.Types.RCD_trip_time, Measurement.Types.RCD_Uc, Measurement.Types.RCD_AUTO
+                        take("RCDImess", Reading(g, "I", "Id"))
+                        take("RCDVmess", Reading(g, "Ut", "Uc"))
+                End Select
+            Next
+            Return changes
+        End Function
+
+        ''' <summary>The first non-zero reading of a group under one of the symbols, or 0.</summary>
+        Private Shared Function Reading(g As Instruments.MeasurementGroup, ParamArray symbols As String()) As Double
+            Return g.Measurements.Where(Function(r) symbols.Contains(r.Symbol) AndAlso r.Value <> 0).Select(Function(r) r.Value).FirstOrDefault()
+        End Function
+
+        ''' <summary>The circuit of the project a group's extra fields name, or Nothing.</summary>
+        Private Function NamedCircuit(g As Instruments.MeasurementGroup) As Circuit
+            Dim aux = {g.Aux1, g.Aux2, g.Aux3, g.Aux4}.Where(Function(a) Not String.IsNullOrWhiteSpace(a)).Select(Function(a) a.Trim).ToList
+            If aux.Count = 0 Then Return Nothing
+            For Each board As Pinakas In _Project.PPCNode.GetSubPinakesRecursive()
+                For Each c As Circuit In board.AllCircuitsPlusIncomer
+                    Dim no As String = c.SingleLineNoFinal
+                    If aux.Contains($"{board.ShortName}.{no}") OrElse (aux.Contains(board.ShortName) AndAlso aux.Contains(no)) Then Return c
+                Next
+            Next
+            Return Nothing
+        End Function
 
         ''' <summary>Forgets the measurement files of the protocol (undoable).</summary>
         Private Sub ButtonClear_Click(sender As Object, e As EventArgs) Handles ButtonClear.Click
