@@ -58,8 +58,8 @@ Namespace Installations.UI
 
 #Region " Tree and grids "
         Private Sub MyTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles MyTree.AfterSelect
-            ' The circuits of the board, its incomer first; other nodes show none.
-            ' A board shows its circuits over the protocol's tabs; any other node shows the tabs.
+            ' A board shows its circuits, its incomer first, over the protocol's tabs; any other
+            ' node shows the tabs.
             If ActivePinakas Is Nothing Then
                 GridCircuits.DataSource = Nothing
                 tbcInspectionProtocol.BringToFront()
@@ -127,7 +127,7 @@ Namespace Installations.UI
         ''' board's circuit ("DB1.3", or "DB1" and "3") goes to that circuit, the others to the
         ''' circuit the file was loaded for (Nothing: none).
         ''' </summary>
-        Friend Sub LoadMeasurementFile(forCircuit As Circuit)
+        Private Sub LoadMeasurementFile(forCircuit As Circuit)
             Dim frm As New Instruments.UI.frmInstrumentMeasurement(Application.Current.Folders.MyDocumentsFolder, "")
             If frm.ShowDialog = DialogResult.OK AndAlso frm.Measurement IsNot Nothing Then
                 Dim changes As New List(Of UndoableChange) From {UndoableChange.AddToList(frm.Measurement, _Project.InspectionProtocol.MeasurementFiles)}
