@@ -230,9 +230,9 @@ Public Class AshraeLegacyFunctions
                 Dim heatGainUnshad As Double
                 Dim heatGainShad As Double
 
-                heatGainUnshad = SHGFi
-                ' In the unit the SHGFs are kept in (kW/m²), as SHGFi above, so the two terms blend.
-                heatGainShad = room.Project.Location.GetSHGFMinOfMonthAndSolarTime(month, Te_Solar, Units.Power.kWPerM2)
+                ' Both terms in W/m² (the SHGFs are kept in kW/m²), so that the hourly gain is in W.
+                heatGainUnshad = Units.UnitConverter.ConvertPower(SHGFi, Units.Power.kWPerM2, Units.Power.Watt)
+                heatGainShad = room.Project.Location.GetSHGFMinOfMonthAndSolarTime(month, Te_Solar, Units.Power.Watt)
                 Dim shadingSystemCoefficient As Double = window.ShadingCoefficient
 
                 ' Example: area 2, shading coefficient 0.8, SHGF 200, minimum 30, 40 % shaded
