@@ -519,6 +519,12 @@ Public Class ThermalBridge
             Return CType(_AddedBy.Value, AddedBy)
         End Get
     End Property
+    ''' <summary>
+    ''' Marks who placed the bridge; the surface discoverer marks the bridges it places on the rooms' surfaces.
+    ''' </summary>
+    Friend Sub SetAddedBy(value As AddedBy)
+        _AddedBy.Value = value
+    End Sub
     Public ReadOnly Property RoomName As String
         Get
             Return Me.Room?.Name

@@ -111,6 +111,8 @@ Namespace SurfaceDiscovery
         Private Sub DiscoverThermalBridges()
             If cancelPending Then Return
             thermalBridges = GetUserDefinedThermalBridges.Concat(GetOpeningThermalBridges).ToList
+            ' The bridges placed here are the discoverer's, as its surfaces: a new discovery replaces them.
+            thermalBridges.ForEach(Sub(b) b.SetAddedBy(AddedBy.SurfaceDiscoverer))
         End Sub
 
         Private Function GetUserDefinedThermalBridges() As IEnumerable(Of ThermalBridge)
