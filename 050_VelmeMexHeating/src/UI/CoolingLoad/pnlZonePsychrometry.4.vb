@@ -41,6 +41,8 @@ Partial Public Class pnlZonePsychrometry
     Public Sub SetFlat(flat As VelmeMex.Heating.Elements.Flat)
         activeFlat = flat
         If flat IsNot Nothing Then _xControls.SetDatasource(flat.PsychrometryData, "psychdata")
+        ' The zone's calculated loads (RSH, RLH) are shown from the zone itself.
+        If flat IsNot Nothing Then _xControls.SetDatasource(flat, "flat")
         _xControls.Update("")
         RefreshPsychrometry()
     End Sub
@@ -55,9 +57,13 @@ Partial Public Class pnlZonePsychrometry
         activeFlat.PsychrometryData.ErrorNo = 0
         _PsychrometryChartSegments.Clear()
         _PsychrometryResults.Clear()
+        ' The loads the zone is treated with, as its mode says: the calculated ones or the user's.
+        pnlZoneLoadsFromCalculation.Visible = activeFlat.PsychrometryData.ZoneLoadSource = CoolingSettings.ProjectZoneLoads.Fromcalculation
+        pnlZoneLoadsFromUser.Visible = Not pnlZoneLoadsFromCalculation.Visible
         ' -99 is the outdoor air's "no value" (no weather-file peak before a calculation): the
-        ' lines are drawn only once the outdoor air is known, as nOAW and nOAWB treat it.
-        If Not (nOADB < 0 Or nOARH < 0) Then
+        ' lines are drawn only once the outdoor air is known, as nOAW and nOAWB treat it, and the
+        ' zone has a load to treat (an SHF of 0 has no apparatus dew point, so no coil process).
+        If Not (nOADB < 0 Or nOARH < 0) AndAlso SHF > 0 Then
             AddPsychrometryLine1_2()
             AddPsychrometryLine2_3()
             AddPsychrometryLine3_0()
@@ -121,6 +127,7 @@ Partial Public Class pnlZonePsychrometry
     ''' </summary>
     Private Sub _xControls_ControlChangedData(sender As XControl, cmd As Command) Handles _xControls.ControlChangedData
         RaiseEvent DataChanged(cmd, sender)
+        _xControls.Update("")
         RefreshPsychrometry()
     End Sub
 
