@@ -227,6 +227,46 @@ Partial Public Class HeatingProject
 
 #Region "Loads"
 
+    ''' <summary>
+    ''' Discovers again the surfaces and thermal bridges of every room from the building model,
+    ''' keeping the user's modifications, as one command, executed with afterDoUndoRedo run after it
+    ''' and after its undo and redo. Nothing when the discovery was cancelled.
+    ''' </summary>
+    Public Function RediscoverSurfaces(afterDoUndoRedo As Action) As Command
+        Dim discoverer As New Architectural.SurfaceDiscovery.RoomSurfaceDiscoverer(Building)
+        Dim result = discoverer.Discover()
+        If result Is Nothing OrElse result.Cancelled Then Return Nothing
+        Dim cmd = result.ApplyTo(Building, Architectural.Elements.SurfaceSettingsToKeep.LoadFromDisk())
+        If cmd Is Nothing Then Return Nothing
+        cmd.Description = SimpleLocalization.L("Rediscover surfaces", "Επαναπροσδιορισμός επιφανειών")
+        cmd.WithAfterDoUndoRedoAction(afterDoUndoRedo)
+        cmd.Execute()
+        HeatingSettings.HeatLoadElementsHash = BuildingHash()
+        Return cmd
+    End Function
+
+    ''' <summary>
+    ''' True when the rooms or the elements of the building changed since the surfaces were last
+    ''' discovered, so the rooms' surfaces must be discovered again before the heat loads are.
+    ''' </summary>
+    Public ReadOnly Property SurfacesAreOutOfDate As Boolean
+        Get
+            Return HeatingSettings.HeatLoadElementsHash <> BuildingHash()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A fingerprint of the rooms and the elements of the building, stored at each discovery.
+    ''' </summary>
+    Private Function BuildingHash() As String
+        Dim rooms = Building.Rooms.Select(Function(r) $"{r.guid}:{If(r.Polyline Is Nothing, "", r.Polyline.DebugStringN3)}")
+        Dim elements = Building.Elements.Select(Function(e) e.guid.ToString)
+        Dim text = String.Join(";", rooms.Concat(elements))
+        Using sha = System.Security.Cryptography.SHA1.Create()
+            Return Convert.ToBase64String(sha.ComputeHash(Encoding.UTF8.GetBytes(text)))
+        End Using
+    End Function
+
     Public Sub CalculateHeatLoad() Implements IProjectWithBuildingCalculations.CalculateHeatLoad
         ' Only rooms in FromRoomSurfaces mode are recalculated; other rooms keep their current
         ' values.

@@ -121,7 +121,8 @@ Namespace Tools
 			' come from the active floor only.
 			Dim Legends = Building.Elements.Where(Function(e) e.GetType.IsAssignableFrom(GetType(SymbolsLegend))).ToList
 
-			Return (rads.Concat(ucs).Concat(mfs).Concat(fans).Concat(SimpleRooms).Concat(Legends))
+			' As elements from the start: lists of unrelated kinds have no common type to join them in.
+			Return (rads.Cast(Of Element).Concat(ucs).Concat(mfs).Concat(fans).Concat(SimpleRooms).Concat(Legends))
 
 		End Function
 

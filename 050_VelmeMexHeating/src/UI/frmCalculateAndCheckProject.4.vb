@@ -37,13 +37,15 @@ Partial Public Class frmCalculateAndCheckProject
     End Sub
 
     ''' <summary>
-    ''' Checks the piping, calculates the heat loads, the cooling loads (with the licensed module)
+    ''' Checks the piping, discovers the rooms' surfaces again if the building changed since they
+    ''' were last discovered (as the heat load tab does), calculates the heat loads, the cooling loads (with the licensed module)
     ''' and every pipe route, then refills the grids, the errors and the warnings, refreshes the
     ''' coverage legends and lets the caller redraw.
     ''' </summary>
     Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
         Dim steps As New List(Of Action) From {
             Sub() _Project.ValidateProject(),
+            Sub() If _Project.SurfacesAreOutOfDate Then _Project.RediscoverSurfaces(AddressOf _Project.CalculateHeatLoad),
             Sub() _Project.CalculateHeatLoad(),
             Sub() If VelmeMex.Licensing.Utils.HasCoolingLoadsModule Then _Project.CalculateCoolingLoad(),
             Sub() _Project.PipeRoutes.ToList.ForEach(Sub(pr) pr.Calculate()),

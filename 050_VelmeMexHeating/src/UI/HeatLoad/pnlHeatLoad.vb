@@ -168,40 +168,18 @@ Partial Public Class pnlHeatLoad
 
 #Region "Surfaces"
     ''' <summary>
-    ''' Discovers again the surfaces and thermal bridges of every room from the building model,
-    ''' keeping the user's modifications, then recalculates the loads. The change is done here and
-    ''' raised as one undoable command.
+    ''' Discovers again the surfaces and thermal bridges of every room, then recalculates the loads
+    ''' (HeatingProject.RediscoverSurfaces), and raises the change as one undoable command.
     ''' </summary>
     Public Sub RediscoverSurfaces()
-        Dim discoverer As New RoomSurfaceDiscoverer(_Project.Building)
-        Dim result = discoverer.Discover()
-        If result Is Nothing OrElse result.Cancelled Then Return
-        Dim cmd = result.ApplyTo(_Project.Building, SurfaceSettingsToKeep.LoadFromDisk())
-        If cmd Is Nothing Then Return
-        cmd.Description = SimpleLocalization.L("Rediscover surfaces", "Επαναπροσδιορισμός επιφανειών")
-        cmd.WithAfterDoUndoRedoAction(AddressOf AfterSurfacesChanged)
-        cmd.Execute()
-        _Project.HeatingSettings.HeatLoadElementsHash = BuildingHash()
-        RaiseEvent DataChanged(cmd, Me)
+        Dim cmd = _Project.RediscoverSurfaces(AddressOf AfterSurfacesChanged)
+        If cmd IsNot Nothing Then RaiseEvent DataChanged(cmd, Me)
     End Sub
 
     Private Sub AfterSurfacesChanged()
         _Project.CalculateHeatLoad()
         ReloadTree()
     End Sub
-
-    ''' <summary>
-    ''' A fingerprint of the rooms and the elements of the building. When it differs from the one
-    ''' stored at the last discovery, the surfaces are discovered again on showing the tab.
-    ''' </summary>
-    Private Function BuildingHash() As String
-        Dim rooms = _Project.Building.Rooms.Select(Function(r) $"{r.guid}:{If(r.Polyline Is Nothing, "", r.Polyline.DebugStringN3)}")
-        Dim elements = _Project.Building.Elements.Select(Function(e) e.guid.ToString)
-        Dim text = String.Join(";", rooms.Concat(elements))
-        Using sha = System.Security.Cryptography.SHA1.Create()
-            Return Convert.ToBase64String(sha.ComputeHash(Encoding.UTF8.GetBytes(text)))
-        End Using
-    End Function
 
     Private Sub ToggleSurfaceType(contactType As SurfaceHeatingType)
         Dim settings = _Project.Building.ViewSettings
@@ -348,7 +326,7 @@ Partial Public Class pnlHeatLoad
     ''' discovery, the loads are calculated and the tree is rebuilt.
     ''' </summary>
     Public Sub TabActivated() Implements INotifyOnTabActivate.TabActivated
-        If _Project.HeatingSettings.HeatLoadElementsHash <> BuildingHash() Then
+        If _Project.SurfacesAreOutOfDate Then
             RediscoverSurfaces()
         Else
             _Project.CalculateHeatLoad()
