@@ -363,4 +363,63 @@ Public Class CoolingLoadPanel
         Assert.IsTrue(room.QWALL > 0 AndAlso room.QWALL < room.RSH, $"Qwall {room.QWALL}, RSH {room.RSH}")
     End Sub
 
+    <TestMethod>
+    Public Sub Window_SolarGainInW()
+        ' An unshaded window's solar gain at its sunniest hour is area × shading coefficient × SHGF,
+        ' the SHGFs being kept in kW/m² and the gain given in W.
+        ClickWallTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickWindowTool()
+        Click(5, 0.05)
+        ClickRoomTool()
+        Click(5, 5)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickHeatLoadRibbonTab()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim room = prjh.Rooms().Single
+        Dim window = room.Surfaces.Single(Function(s) s.IsOpening)
+        Dim gain = room.CoolingCalculationResults.Single(Function(c) c.Month = 7 AndAlso c.Key = Component.Key.HG_GLASS_SOLAR).HourlyValues.Array
+        Dim shgf = prjh.Location.SHGFs.Single(Function(s) s.Month = 7).HourlyValues.Max(Function(h) h(window.Orientation))
+        Assert.AreEqual(CDbl(window.Area) * window.ShadingCoefficient * shgf * 1000, gain.Max, 0.001 * gain.Max)
+    End Sub
+
+    <TestMethod>
+    Public Sub ZonePsychrometry_ZoneLoadsAndManualLoads()
+        ' The panel shows the zone's calculated RSH; switching to loads defined manually (still 0)
+        ' redraws the processes without an exception.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim node = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#ZonePsychrometry"))
+        SelectTreeNode("CoolingLoadTree", node.Name)
+        Dim flat = prjh.Flats.Single
+        Assert.IsTrue(flat.RSH > 0)
+        StringAssert.StartsWith(FocusedPanelTester.GetControl(Of Label)("Label13").Text.Trim, flat.RSH.ToString("N0"))
+        FocusedPanelTester.GetControl(Of RadioButton)("optSpaceLoadsAreDefinedManually").Checked = True
+        Assert.AreEqual(VelmeMex.Heating.CoolingSettings.ProjectZoneLoads.FromUser, flat.PsychrometryData.ZoneLoadSource)
+    End Sub
+
+    <TestMethod>
+    Public Sub RoomPeopleGrid_EditQuantity()
+        ' An edited cell is committed as the user ends the edit; the panel rebinds its grid on
+        ' AfterCellUpdate, which comes after the edit has ended.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        Dim peopleNode = GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_People"))
+        SelectTreeNode("CoolingLoadTree", peopleNode.Name)
+        Dim grid As DataGridView = FocusedPanelTester.GetGrid("GridRoomPeople").GridControl
+        ' A user's edit runs in a shown grid, which has its window.
+        Dim handle = grid.Handle
+        grid.CurrentCell = grid.Rows(0).Cells("Quantity")
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = "10"
+        grid.EndEdit()
+        System.Windows.Forms.Application.DoEvents()
+        Assert.AreEqual(10.0, prjh.Rooms().Single.People.Single.Quantity, 0.001)
+    End Sub
+
 End Class

@@ -141,6 +141,54 @@ Public Class SimpleScenarios
 
     End Sub
 
+    <TestMethod()> Public Sub RediscoverSurfaces_WindowBridgesOnce()
+
+        ' Rediscovering replaces the thermal bridges the discoverer placed at the window, so their
+        ' number and the room's load stay as they were.
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+        Call Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+        Call Architectural.Tests.Abbreviations.ClickWindowTool()
+        Call Architectural.Tests.Abbreviations.Click(5, 0.05)
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.Click(2.5, 2.5)
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Dim r As Room = prjh.Rooms.Single()
+        Dim bridges As Integer = r.ThermalBridges.Count
+        Dim heatLoad As Double = r.HeatLoad
+        Call Abbreviations.ClickRediscoverSurfacesTool()
+
+        Assert.IsTrue(bridges > 0)
+        Assert.AreEqual(bridges, r.ThermalBridges.Count)
+        Call Util.AssertDoublesAreEqual(heatLoad, r.HeatLoad)
+
+    End Sub
+
+    <TestMethod()> Public Sub CalculateAndCheck_StartSeesANewWindow()
+
+        ' A window drawn after the heat load tab found the surfaces: Start finds them again before
+        ' it calculates, then the plan is redrawn with its elements.
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+        Call Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.Click(2.5, 2.5)
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Dim r As Room = prjh.Rooms.Single()
+        Dim withoutWindow As Double = r.HeatLoad
+        Call Architectural.Tests.Abbreviations.ClickBuildingModelRibbonTab()
+        Call Architectural.Tests.Abbreviations.ClickWindowTool()
+        Call Architectural.Tests.Abbreviations.Click(5, 0.05)
+        prjh.CreateWeatherFileIfNeccessary()
+
+        Dim form As New UI.frmCalculateAndCheckProject(prjh, AddressOf New Tools.HeatingExtraTools(prjh).ResketchElementsAfterCalculation)
+        form.GetType().GetMethod("btnStart_Click", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
+
+        Assert.IsTrue(r.HeatLoad > withoutWindow, $"{r.HeatLoad} W, {withoutWindow} W without the window")
+
+    End Sub
+
 End Class
 
 <TestClass()>
