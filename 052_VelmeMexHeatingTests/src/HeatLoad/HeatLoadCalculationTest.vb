@@ -182,10 +182,14 @@ Public Class SimpleScenarios
         Call Architectural.Tests.Abbreviations.Click(5, 0.05)
         prjh.CreateWeatherFileIfNeccessary()
 
-        Dim form As New UI.frmCalculateAndCheckProject(prjh, AddressOf New Tools.HeatingExtraTools(prjh).ResketchElementsAfterCalculation)
+        Dim tools As New Tools.HeatingExtraTools(prjh)
+        Dim resketched As IEnumerable = Nothing
+        AddHandler tools.ResketchElements, Sub(elements) resketched = elements
+        Dim form As New UI.frmCalculateAndCheckProject(prjh, AddressOf tools.ResketchElementsAfterCalculation)
         form.GetType().GetMethod("btnStart_Click", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(form, {form, EventArgs.Empty})
 
         Assert.IsTrue(r.HeatLoad > withoutWindow, $"{r.HeatLoad} W, {withoutWindow} W without the window")
+        Assert.IsTrue(resketched.Cast(Of Object).Contains(r.ArchRoom))
 
     End Sub
 
