@@ -373,7 +373,7 @@ Public MustInherit Class Project
             Dim msg As String = ioex.Message
             ' A file held open elsewhere maps to FileLocked with no message box; other IO errors
             ' are shown and reported as UnknownError.
-            If msg.ToLowerInvariant.Contains("being used by another") Then
+            If msg.ToLowerInvariant.Contains("being used by another") OrElse ioex.HResult = &H80070020 Then
                 ret = OpenProjectResult.FileLocked
                 Exit Sub
             Else

@@ -70,6 +70,43 @@ Public Class Projects
         Assert.AreEqual(saved.Building.Floors.Count, opened.Building.Floors.Count)
     End Sub
 
+    ''' <summary>
+    ''' A text file named like a project is reported, and the main form keeps its project.
+    ''' </summary>
+    <TestMethod> Public Sub TextFileWithProjectExtension_IsNotShown()
+        Dim file = Path.Combine(Path.GetTempPath, System.Guid.NewGuid.ToString & ".heatingproj")
+        System.IO.File.WriteAllText(file, "not a project")
+        Dim shown = TestBed.Current.mainForm.Project
+        CloseMessageBoxes(Sub() FormsApplication.Current.OpenProject(file))
+        Assert.AreSame(shown, TestBed.Current.mainForm.Project)
+    End Sub
+
+    ''' <summary>
+    ''' A project file that is already open (saved, so locked) opens again as FileLocked.
+    ''' </summary>
+    <TestMethod> Public Sub ProjectAlreadyOpen_IsFileLocked()
+        Dim file = Path.Combine(Path.GetTempPath, System.Guid.NewGuid.ToString & ".heatingproj")
+        Dim saved = CType(TestBed.Current.project, HeatingProject)
+        Assert.AreEqual(Project.SaveProjectResult.Ok, saved.Save(file))
+        Dim result = Project.OpenProjectResult.Abort
+        CloseMessageBoxes(Sub()
+                              Dim again As New HeatingProject(file, result)
+                          End Sub)
+        saved.Unlock()
+        Assert.AreEqual(Project.OpenProjectResult.FileLocked, result)
+    End Sub
+
+    ''' <summary>
+    ''' Closes the message boxes that action shows.
+    ''' </summary>
+    Private Shared Sub CloseMessageBoxes(action As Action)
+        Using timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+            timer.Start()
+            action()
+        End Using
+    End Sub
+
     <TestMethod> Public Sub ProjectDefaultValues()
         ' The default project must start with exactly four manifolds; changing the template's
         ' default manifolds breaks this.

@@ -229,7 +229,7 @@ Public MustInherit Class FormsApplication
                 result = Project.OpenProjectResult.UnknownError
                 DebugLog(ex.ToString())
             End Try
-            If p Is Nothing Then
+            If p Is Nothing OrElse result <> Project.OpenProjectResult.OK Then
                 MsgBox(SimpleLocalization.L($"The project {filename} could not be opened ({result}).", $"Το έργο {filename} δεν άνοιξε ({result})."), MsgBoxStyle.Exclamation, Label)
                 Continue For
             End If
