@@ -97,6 +97,22 @@ Public Class Projects
     End Sub
 
     ''' <summary>
+    ''' The start page's settings: the report settings tab the program puts in front shows its own
+    ''' page, and only that page shows.
+    ''' </summary>
+    <TestMethod> Public Sub SettingsFirstTab_ShowsItsOwnPage()
+        Using host As New Form
+            Dim start As New VelmeMex.Applications.WindowsForms.HeatingDesign.pnlStartPage With {.Dock = DockStyle.Fill}
+            host.Controls.Add(start)
+            host.Show()
+            start.ShowSettings()
+            Dim tabs = CType(start.Controls.Find("TabSettingsGroups", True)(0), TabControl)
+            Assert.IsTrue(tabs.SelectedTab.Visible)
+            Assert.AreEqual(1, tabs.TabPages.Cast(Of TabPage)().Count(Function(p) p.Visible))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Closes the message boxes that action shows.
     ''' </summary>
     Private Shared Sub CloseMessageBoxes(action As Action)

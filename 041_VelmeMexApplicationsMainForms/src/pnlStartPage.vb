@@ -113,6 +113,9 @@ Public MustInherit Class pnlStartPage
                 ExtraPanel.Dock = DockStyle.Fill
             End If
         Next
+        ' Under Mono a tab inserted in front leaves the page selected before it shown: selecting
+        ' again shows the first tab's own page.
+        If TabSettingsGroups.TabCount > 1 Then TabSettingsGroups.SelectedIndex = 1 : TabSettingsGroups.SelectedIndex = 0
 
         Select Case Application.Id
             Case SupportedApplication.Datasheet, SupportedApplication.DatasheetEl, SupportedApplication.Report
