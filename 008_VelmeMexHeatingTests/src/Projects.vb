@@ -112,6 +112,22 @@ Public Class Projects
         End Using
     End Sub
 
+    <TestMethod> Public Sub StartPage_LicenseAgreementOpens()
+        ShowStartPageView("EULA")
+    End Sub
+
+    <TestMethod> Public Sub StartPage_AboutOpens()
+        ShowStartPageView("AboutTool")
+    End Sub
+
+    ''' <summary>
+    ''' Chooses a view of the start page, as its ribbon option does.
+    ''' </summary>
+    Private Shared Sub ShowStartPageView(key As String)
+        Dim start As New VelmeMex.Applications.WindowsForms.HeatingDesign.pnlStartPage
+        start.UpdateMyToolset(key, New VelmeMex.WindowsForms.Toolsets.OptionButtonChangedEventArgs(start.ToolSet, True, New List(Of String)))
+    End Sub
+
     ''' <summary>
     ''' Closes the message boxes that action shows.
     ''' </summary>
