@@ -82,4 +82,13 @@ Imports VelmeMex.Piping.Elements
         Next
     End Sub
 
+    ''' <summary>
+    ''' The floor heating settings open on the project's supply and return line types (SOLID, DASHED),
+    ''' which a drawing holds.
+    ''' </summary>
+    <TestMethod()> Public Sub FloorHeatingSettings_Open()
+        Using pnl As New VelmeMex.Heating.UI.pnlFloorHeatingSettings(prjh, prjh.FloorHeatingSettings, prjh.Units)
+        End Using
+    End Sub
+
 End Class

@@ -94,7 +94,7 @@ namespace VectorDraw.Professional.vdObjects
         public object Tag2 { get; set; }
         public int ImageSaveSize { get; set; } = 800;
 
-        /// <summary>Starts an empty drawing: one model layout, layer "0", the SOLID line type.</summary>
+        /// <summary>Starts an empty drawing: one model layout, layer "0", the line types the code names.</summary>
         public void New()
         {
             Model = new vdLayout(this, "Model");
@@ -105,7 +105,7 @@ namespace VectorDraw.Professional.vdObjects
             Blocks = new vdBlocks { Owner = this };
             HatchPatterns = new vdHatchPatterns { Owner = this };
             LineTypes = new vdLineTypes { Owner = this };
-            LineTypes.Add("SOLID");
+            foreach (var name in StandardLineTypes) LineTypes.Add(name);
             Images = new vdImageDefs { Owner = this };
             Selections = new vdSelections();
             Groups = new vdArray<vdGroup>();
@@ -113,6 +113,9 @@ namespace VectorDraw.Professional.vdObjects
             IsModified = false;
             AfterNewDocument?.Invoke(this, EventArgs.Empty);
         }
+
+        /// <summary>The line types a new drawing holds: those the code names (SOLID first).</summary>
+        static readonly string[] StandardLineTypes = { "SOLID", "CONTINUOUS", "DASHED", "HIDDEN", "HIDDEN2", "DOT", "CENTER", "CENTER2", "DASHDOT2", "PHANTOM", "PHANTOM2", "PHANTOMX2", "DASHED0", "DOT0", "DASHDOT0", "DASHDOTDOT0" };
 
         public vdEntities ActiveLayOutEntities { get { return ActiveLayOut.Entities; } }
 
