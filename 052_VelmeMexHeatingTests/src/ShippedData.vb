@@ -91,4 +91,15 @@ Imports VelmeMex.Piping.Elements
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Climate data: the mean monthly values of the project's location list the twelve months.
+    ''' </summary>
+    <TestMethod()> Public Sub ClimateData_MonthlyValuesListTheMonths()
+        Using pnl As New VelmeMex.WeatherFiles.UI.pnlLocation(prjh.Units)
+            pnl.ActiveLocation = prjh.Location
+            Dim grid = CType(pnl.Controls.Find("DBGridMeanRadiationPerMonth", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Assert.AreEqual(12, grid.Rows.Count)
+        End Using
+    End Sub
+
 End Class

@@ -62,6 +62,13 @@ Namespace UI
                     _Controls.SetDatasource(_Location.Country, "Countries")
                 End If
                 _Controls.SetDatasource(_Location, "Locations")
+                ' A location stored without its monthly values (radiation) gets the twelve months a
+                ' new location starts with, so that the grid lists the months to fill in.
+                If Not _Location.MonthlyRadiation.Any() Then
+                    For month As Integer = 1 To 12
+                        _Location.MonthlyRadiation.Add(New Radiation With {.Month = month})
+                    Next
+                End If
                 _xGridWeather.Datasource = _Location.MonthlyWeather
                 _xGridRadiation.Datasource = _Location.MonthlyRadiation
             End Set
