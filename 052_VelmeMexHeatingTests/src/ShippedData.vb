@@ -92,6 +92,14 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' The template's location (Athens) lies in a climate zone of the project's national standard.
+    ''' </summary>
+    <TestMethod()> Public Sub NewProject_LocationHasAClimateZone()
+        Assert.IsNotNull(prjh.ClimateZone)
+        Assert.AreEqual("Zone B", prjh.ClimateZone.Name)
+    End Sub
+
+    ''' <summary>
     ''' Climate data: the mean monthly values of the project's location list the twelve months.
     ''' </summary>
     <TestMethod()> Public Sub ClimateData_MonthlyValuesListTheMonths()
