@@ -82,4 +82,32 @@ Imports VelmeMex.Piping.Elements
         Next
     End Sub
 
+    ''' <summary>
+    ''' The floor heating settings open on the project's supply and return line types (SOLID, DASHED),
+    ''' which a drawing holds.
+    ''' </summary>
+    <TestMethod()> Public Sub FloorHeatingSettings_Open()
+        Using pnl As New VelmeMex.Heating.UI.pnlFloorHeatingSettings(prjh, prjh.FloorHeatingSettings, prjh.Units)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The template's location (Athens) lies in a climate zone of the project's national standard.
+    ''' </summary>
+    <TestMethod()> Public Sub NewProject_LocationHasAClimateZone()
+        Assert.IsNotNull(prjh.ClimateZone)
+        Assert.AreEqual("Zone B", prjh.ClimateZone.Name)
+    End Sub
+
+    ''' <summary>
+    ''' Climate data: the mean monthly values of the project's location list the twelve months.
+    ''' </summary>
+    <TestMethod()> Public Sub ClimateData_MonthlyValuesListTheMonths()
+        Using pnl As New VelmeMex.WeatherFiles.UI.pnlLocation(prjh.Units)
+            pnl.ActiveLocation = prjh.Location
+            Dim grid = CType(pnl.Controls.Find("DBGridMeanRadiationPerMonth", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Assert.AreEqual(12, grid.Rows.Count)
+        End Using
+    End Sub
+
 End Class
