@@ -125,6 +125,18 @@ Public Class eSymbol
     Public Overrides Sub UpdateGeometry(Optional ByVal Args As Object = Nothing)
     End Sub
 
+    ''' <summary>
+    ''' Gives the symbol the box and the anchor points of its block as sketched; whoever draws the
+    ''' symbol sets them, as UpdateGeometry has no drawing to read the block from.
+    ''' </summary>
+    Friend Sub SetBlockGeometry(box As Box, anchors As IEnumerable(Of Point))
+        Me._BoundingBox = box
+        Me.AnchorPoints.Clear()
+        For Each p As Point In anchors
+            Me.AnchorPoints.Add(New Architectural.Elements.aPoint(p, Me))
+        Next
+    End Sub
+
 
     Public Overrides ReadOnly Property Grips As List(Of Architectural.Elements.aPoint)
         Get

@@ -57,7 +57,10 @@ Namespace Sketches
         ''' <summary>
         ''' A symbol as placed: the block of its library symbol inserted at its point with its
         ''' scale and rotation (the block's extents as an outline when the drawing has no such
-        ''' block), and its tag when shown. A selected symbol takes the selection colour.
+        ''' block or the block is blank), and its tag when shown. A selected symbol takes the
+        ''' selection colour. The symbol takes its box from the block as placed, and an anchor
+        ''' point at the centre of each circle of the block (at its insertion point when the block
+        ''' has none), as the PV symbols do.
         ''' </summary>
         Public Shared Function GetSymbolSketch(d As vdDocument, s As eSymbol, selected As Boolean, lengthUnit As Integer, sketchType As Sketcher2D.SketchType) As Sketch
             Dim color As Color = If(selected, Sketcher2D.GetProperPenColor2D(selected, sketchType), s.Color)
@@ -67,7 +70,8 @@ Namespace Sketches
             If block Is Nothing AndAlso s.LibSymbol IsNot Nothing AndAlso IO.File.Exists(s.LibSymbol.BlockFullPath) Then
                 block = d.Blocks.AddFromFile(s.LibSymbol.BlockFullPath, True)
             End If
-            If block IsNot Nothing Then
+            Dim anchors As New List(Of Geometry.Point)
+            If block IsNot Nothing AndAlso block.Entities.Count > 0 Then
                 Dim ins As New vdInsert(d)
                 ins.Block = block
                 ins.InsertionPoint = at
@@ -76,6 +80,9 @@ Namespace Sketches
                 ins.Rotation = s.RotationRad
                 ins.PenColor.SystemColor = color
                 figs.Add(ins)
+                For Each c In ins.Explode().OfType(Of vdCircle)()
+                    anchors.Add(New Geometry.Point(c.Center.x, c.Center.y, 0.0))
+                Next
             Else
                 Dim lx = 0.1, rx = 0.1, h = 0.2
                 If s.LibSymbol IsNot Nothing Then
@@ -85,6 +92,8 @@ Namespace Sketches
                 End If
                 figs.Add(NewPolyline(d, Rectangle(at, lx * s.Scale, rx * s.Scale, h / 2 * s.Scale, h / 2 * s.Scale, s.RotationRad), color, True))
             End If
+            If anchors.Count = 0 Then anchors.Add(New Geometry.Point(at.x, at.y, 0.0))
+            s.SetBlockGeometry(New Geometry.Box(figs(0).BoundingBox), anchors)
             If s.ShowTag AndAlso s.FinalTag.Trim <> "" Then
                 figs.Add(NewText(d, s.FinalTag, s.TagPoint.TogPoint, s.TagHeight, color))
             End If

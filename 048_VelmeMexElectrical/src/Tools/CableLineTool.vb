@@ -138,6 +138,7 @@ Class CableLineTool
         Else
             _Mode = Mode.CreateLine
         End If
+        UpdatePinakasAndCircuitTools()
         UpdateCableLineTools(False)
     End Sub
 
@@ -381,6 +382,27 @@ Class CableLineTool
         Group.Tools.Add(btnAutoJunction)
         Dim btnAutoSuggest = New StateButton("AutoSuggest", _Strings.LocalizedString("SuggestRoute"), _Strings.LocalizedString("SuggestRoute_Tooltip"), "electrical\suggest_path_32.png", "electrical\suggest_path_32.png", Value:=_Project.ToolSettings.AutoSuggestCableRoutes)
         Group.Tools.Add(btnAutoSuggest)
+
+        Group.Tools.Add(New Combobox("CableLinePinakas", Combobox.ComboboxStyle.DropDownList, 110))
+        Group.Tools.Add(New Combobox("CableLineCircuit", Combobox.ComboboxStyle.DropDownList, 160))
+    End Sub
+
+    ''' <summary>
+    ''' Fills the board and circuit lists of the toolset from the project, the circuits from the
+    ''' board of the next cable, and shows the board and circuit the next cable takes.
+    ''' </summary>
+    Private Sub UpdatePinakasAndCircuitTools()
+        Dim cbPinakas As Combobox = Toolset.GetTool("CableLinePinakas")
+        cbPinakas.Items = New List(Of ComboboxItem) From {New ComboboxItem(Nothing, "-")}
+        cbPinakas.Items.AddRange(_Project.PPCNode.GetSubPinakesRecursive.Select(Function(p) New ComboboxItem(p, p.ShortName)))
+        cbPinakas.Value = _CableLine.Pinakas
+        Dim cbCircuit As Combobox = Toolset.GetTool("CableLineCircuit")
+        cbCircuit.Items = New List(Of ComboboxItem) From {New ComboboxItem(Nothing, "-")}
+        If _CableLine.Pinakas IsNot Nothing Then
+            cbCircuit.Items.AddRange(_CableLine.Pinakas.AllCircuits.Select(Function(c) New ComboboxItem(c, c.SingleLineNo & "-" & c.Load.Name)))
+        End If
+        If _CableLine.Circuit IsNot Nothing AndAlso Not cbCircuit.Items.Any(Function(i) i.Value Is _CableLine.Circuit) Then _CableLine.Circuit = Nothing
+        cbCircuit.Value = _CableLine.Circuit
     End Sub
 
     Public Function SelectedCableLineToolset(c As CableLine) As Toolset
@@ -435,6 +457,7 @@ Class CableLineTool
                 Else
                     _CableLine.Pinakas = Nothing
                 End If
+                UpdatePinakasAndCircuitTools()
                 RaiseEvent UpdateVisualisedToolset(Toolset.Ribbon.Tabs(0), True)
             Case "autosuggest"
                 _Project.ToolSettings.AutoSuggestCableRoutes = CBool(Value)

@@ -18,6 +18,8 @@ Namespace Tools
     ''' the active floor. The tool is named after the group, "{SymbolCategory}Tool" (for example
     ''' "SocketsTool"); its toolset picks the symbol of the group, its scale, rotation, colour and
     ''' the board it is fed from. Each left click adds one symbol through an undoable command.
+    ''' The PV inverter, battery and array tools place their equipment symbols: the tool hands
+    ''' each of its calls to an EquipmentTool of that kind.
     ''' </summary>
     Public Class SymbolTool
         Implements Architectural.Tools.ITool
@@ -39,6 +41,13 @@ Namespace Tools
         Private _Rotation As Double = 0
         Private _Color As Color = Color.Black
         Private _Pinakas As Pinakas
+
+        ''' <summary>The equipment tool that does the work of a PV tool; Nothing for a symbol group.</summary>
+        Private ReadOnly _Equipment As Architectural.Tools.ITool
+        Private Shared ReadOnly EquipmentTypes As New Dictionary(Of String, EquipmentTool.ElementType)(StringComparer.OrdinalIgnoreCase) From {
+            {"PV_InverterTool", EquipmentTool.ElementType.Inverter_Symbol},
+            {"PV_BatteryTool", EquipmentTool.ElementType.Battery_Symbol},
+            {"PV_ArrayTool", EquipmentTool.ElementType.PVArray_Symbol}}
 #End Region
 
 #Region "Construction"
@@ -48,6 +57,13 @@ Namespace Tools
             _project = project
             _StatusLabel = statusLabel
             _Name = toolName
+            If EquipmentTypes.ContainsKey(toolName) Then
+                _Equipment = New EquipmentTool(vd, project, EquipmentTypes(toolName), statusLabel, toolName)
+                AddHandler _Equipment.UndoableCommand, Sub(c) RaiseEvent UndoableCommand(c)
+                AddHandler _Equipment.UpdateVisualisedToolset, Sub(t, v) RaiseEvent UpdateVisualisedToolset(t, v)
+                AddHandler _Equipment.Deactivate, Sub(l) RaiseEvent Deactivate(l)
+                Return
+            End If
             _SelectedSymbol = GroupSymbols.FirstOrDefault
             InitializeToolset()
             InitializeContextMenu()
@@ -125,11 +141,13 @@ Namespace Tools
 
         ReadOnly Property Toolset As Toolset Implements Architectural.Tools.ITool.Toolset
             Get
+                If _Equipment IsNot Nothing Then Return _Equipment.Toolset
                 Return _Toolset
             End Get
         End Property
 
         Public Sub UpdateMyToolset(toolkey As String, e As ToolStateChangedEventArgs) Implements Architectural.Tools.ITool.UpdateMyToolset
+            If _Equipment IsNot Nothing Then _Equipment.UpdateMyToolset(toolkey, e) : Return
             If _ChangeByCode Then Return
             _Toolset.UpdateToolState(toolkey, e)
             Dim value = _Toolset.GetToolValue(toolkey, e)
@@ -192,33 +210,39 @@ Namespace Tools
 
         Public ReadOnly Property ContextMenu As ContextMenuStrip Implements Architectural.Tools.ITool.ContextMenu
             Get
+                If _Equipment IsNot Nothing Then Return _Equipment.ContextMenu
                 Return _ContextMenu
             End Get
         End Property
 
         Public ReadOnly Property TypeOfElementsCreated As System.Type Implements Architectural.Tools.ITool.TypeOfElementsCreated
             Get
+                If _Equipment IsNot Nothing Then Return _Equipment.TypeOfElementsCreated
                 Return GetType(eSymbol)
             End Get
         End Property
 
         Public Sub Activate(Optional args As Object = Nothing) Implements Architectural.Tools.ITool.Activate
+            If _Equipment IsNot Nothing Then _Equipment.Activate(args) : Return
             _StatusLabel.Text = If(_SelectedSymbol Is Nothing, "", _SelectedSymbol.Name)
             _ContextMenuIsVisible = False
             _vd.SetCursor(CursorType.Cross)
         End Sub
 
         Public Sub DeactivateTool() Implements Architectural.Tools.ITool.DeactivateTool
+            If _Equipment IsNot Nothing Then _Equipment.DeactivateTool() : Return
             Reset()
             RaiseEvent Deactivate(Nothing)
         End Sub
 
         Public Sub Reset() Implements Architectural.Tools.ITool.Reset
+            If _Equipment IsNot Nothing Then _Equipment.Reset() : Return
             _ContextMenuIsVisible = False
             document.Redraw(True)
         End Sub
 
         Public Sub Action(cmd As String, arg As Object) Implements Architectural.Tools.ITool.Action
+            If _Equipment IsNot Nothing Then _Equipment.Action(cmd, arg) : Return
             Select Case cmd.ToLowerInvariant
                 Case "selectedsymbol"
                     Dim s = TryCast(arg, Libraries.Symbol)
@@ -227,9 +251,11 @@ Namespace Tools
         End Sub
 
         Public Sub ClearActionDrawFigures() Implements Architectural.Tools.ITool.ClearActionDrawFigures
+            If _Equipment IsNot Nothing Then _Equipment.ClearActionDrawFigures() : Return
         End Sub
 
         Public Sub InitializePropertyGrid(pg As WindowsForms.XPropertyGrid, selection As List(Of Architectural.Elements.Element)) Implements Architectural.Tools.ITool.InitializePropertyGrid
+            If _Equipment IsNot Nothing Then _Equipment.InitializePropertyGrid(pg, selection) : Return
             ' One symbol shows its placement, tag and electrical data; several only what they share.
             If selection.Count = 1 Then
                 pg.Initialize({"SymbolName", "Room", "Pinakas", "InsertionPoint", "Elevation", "ConnectionHeight", "Scale", "Rotation", "Color",
@@ -240,16 +266,20 @@ Namespace Tools
         End Sub
 
         Public Sub PrefilterCommand(cmd As Command) Implements Architectural.Tools.ITool.PrefilterCommand
+            If _Equipment IsNot Nothing Then _Equipment.PrefilterCommand(cmd) : Return
         End Sub
 
         Public Sub SetDocument(document As VectorDraw.Professional.vdObjects.vdDocument) Implements Architectural.Tools.ITool.SetDocument
+            If _Equipment IsNot Nothing Then _Equipment.SetDocument(document) : Return
             Me.document = document
         End Sub
 
         Public Sub MouseLeave(e As EventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseLeave
+            If _Equipment IsNot Nothing Then _Equipment.MouseLeave(e, cancel) : Return
         End Sub
 
         Public Sub MouseDown(e As MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseDown
+            If _Equipment IsNot Nothing Then _Equipment.MouseDown(e, cancel) : Return
         End Sub
 
         ''' <summary>
@@ -257,6 +287,7 @@ Namespace Tools
         ''' and the click that closes it places nothing.
         ''' </summary>
         Public Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean) Implements Architectural.Tools.ITool.MouseUp
+            If _Equipment IsNot Nothing Then _Equipment.MouseUp(e, cancel) : Return
             If _ContextMenuIsVisible Then
                 _ContextMenuIsVisible = False
                 Return
@@ -272,6 +303,7 @@ Namespace Tools
         End Sub
 
         Public Function ActionDraw(sender As Object, action As Object, isHideMode As Boolean, ByRef cancel As Boolean) As Architectural.Tools.ActionDrawResult Implements Architectural.Tools.ITool.ActionDraw
+            If _Equipment IsNot Nothing Then Return _Equipment.ActionDraw(sender, action, isHideMode, cancel)
             If ViewAction OrElse _SelectedSymbol Is Nothing Then Return Architectural.Tools.ActionDrawResult.Empty
             Dim act = CType(action, BaseAction)
             Dim pt = CurrentPoint(act)
@@ -281,6 +313,7 @@ Namespace Tools
         End Function
 
         Public Sub ProcessKeyStroke(lAlt As Boolean, lCtrl As Boolean, lShift As Boolean, keyCode As Keys) Implements Architectural.Tools.ITool.ProcessKeyStroke
+            If _Equipment IsNot Nothing Then _Equipment.ProcessKeyStroke(lAlt, lCtrl, lShift, keyCode) : Return
             If Not lAlt AndAlso Not lCtrl AndAlso Not lShift AndAlso keyCode = Keys.Escape Then
                 Reset()
                 RaiseEvent Deactivate(Nothing)
@@ -305,13 +338,14 @@ Namespace Tools
         End Function
 
         ''' <summary>
-        ''' Adds a symbol of the selected library symbol at the point, with the tool's settings,
-        ''' on the active floor and in the room that holds the point.
+        ''' Adds a symbol of the selected library symbol at the point, with its power and the
+        ''' tool's settings, on the active floor and in the room that holds the point.
         ''' </summary>
         Private Sub AddSymbol(pt As aPoint)
             If _SelectedSymbol Is Nothing Then Return
             Dim s As New eSymbol(New VelmeMex.Geometry.Point(pt), _SelectedSymbol.BlockName)
             s.LibSymbol = _SelectedSymbol
+            s.Power = _SelectedSymbol.Watt
             s.Scale = _Scale
             s.Rotation = _Rotation
             s.Color = _Color

@@ -146,7 +146,8 @@ Namespace UI
 
     ''' <summary>
     ''' Brings a board's circuits in line with the symbols placed for it on the floor plans: for
-    ''' each circuit that symbols are tied to, the load's power becomes the sum of their powers.
+    ''' each circuit that symbols are tied to, the load's power becomes the sum of their powers
+    ''' (symbols in W, loads in kW).
     ''' The list shows circuit, symbols, power now and power from the plans; checked rows are
     ''' applied, as one undoable command (GetUndoCommand) that the caller executes.
     ''' </summary>
@@ -196,7 +197,7 @@ Namespace UI
             Dim perCircuit = SymbolsPerCircuit()
             For Each c As Elements.Circuit In _Pinakas.AllCircuits
                 If Not perCircuit.ContainsKey(c) Then Continue For
-                Dim planKW As Double = perCircuit(c).Sum(Function(s) s.Power)
+                Dim planKW As Double = perCircuit(c).Sum(Function(s) s.Power) / 1000
                 Dim item As New ListViewItem({c.ToString, perCircuit(c).Count.ToString, $"{c.Load.kW:N3}", $"{planKW:N3}"}) With {.Tag = c}
                 ' Rows that differ are checked, so OK applies exactly the differences.
                 item.Checked = System.Math.Abs(c.Load.kW - planKW) > 0.0005
@@ -214,7 +215,7 @@ Namespace UI
             For Each item As ListViewItem In ListCircuits.Items
                 If Not item.Checked Then Continue For
                 Dim c As Elements.Circuit = item.Tag
-                Dim planKW As Double = perCircuit(c).Sum(Function(s) s.Power)
+                Dim planKW As Double = perCircuit(c).Sum(Function(s) s.Power) / 1000
                 changes.Add(New Undo.UndoableChange(c.Load, NameOf(c.Load.kW), planKW, c.Load.kW, Nothing, c.ToString))
             Next
             Return New Tools.ElementCommand(changes, Text, _Pinakas, _Pinakas, Nothing, CType(Nothing, List(Of VelmeMex.Electrical.Elements.BusbarElement)), Nothing, True)
