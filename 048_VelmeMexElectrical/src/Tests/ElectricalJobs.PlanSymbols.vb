@@ -1,0 +1,80 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports VelmeMex.Architectural.Tools
+Imports VelmeMex.Electrical.Elements
+Imports VelmeMex.Electrical.Libraries
+Imports VelmeMex.Tests.Abbreviations
+Imports VelmeMex.WindowsForms.Toolsets
+Imports Point = VelmeMex.Geometry.Point
+
+Namespace Tests
+
+    ''' <summary>
+    ''' The plan's symbols as the Building model's tools place them: box, anchor points, power and
+    ''' circuit; the PV equipment tools.
+    ''' </summary>
+    Partial Public Class ElectricalJobs
+
+        Private Shared ReadOnly Property PlanProject As ElectricalProject
+            Get
+                Return CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            End Get
+        End Property
+
+        ''' <summary>Clicks a Building model tool of the ribbon, then the plan at a point.</summary>
+        Private Shared Function ClickToolAt(toolKey As String, p As Point) As ITool
+            frm.ClickBuildingModelRibbonTab()
+            frm.ClickRibbonButton(toolKey)
+            Dim pnl = CType(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
+            If p IsNot Nothing Then pnl.Editor2dClick(p)
+            Return pnl.ActiveTool
+        End Function
+
+        <TestMethod()> Public Sub DrawnSymbolIsHitAndAnchoredWhereItsBlockIs()
+            ' A wall switch: its block's circle is its connection point.
+            Dim switch = Symbols.SharedLib.SymbolGroups.First(Function(g) g.Type = Enumerations.SymbolCategory.Wall_Switches).Symbols(0)
+            Dim s As New eSymbol(New Point(2, 3, 0), switch.BlockName) With {.LibSymbol = switch}
+            Sketches.Sketcher.GetSymbolSketch(New VelmeMex.Drawings.Document().vdDoc, s, False, 0, Architectural.Sketches.Sketcher2D.SketchType.Normal)
+            Assert.IsTrue(s.IsPointInside(New Point(2.02, 3.02, 0)))
+            Assert.IsTrue(s.AnchorPoints.Single().Equals2D(New Point(2, 3, 0), 0.001))
+        End Sub
+
+        <TestMethod()> Public Sub PlacedSocketTakesTheLibraryPower()
+            ClickToolAt("SocketsTool", New Point(1, 1, 0))
+            Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
+            Assert.IsTrue(s.Power > 0)
+            Assert.AreEqual(s.LibSymbol.Watt, s.Power)
+        End Sub
+
+        <TestMethod()> Public Sub CableToolsetOffersTheCircuitsOfItsBoard()
+            Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
+            board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
+            Dim tool = ClickToolAt("CableLineTool", Nothing)
+            tool.UpdateMyToolset("CableLinePinakas", New ComboboxChangedEventArgs(Nothing, board))
+            Dim circuits = CType(tool.Toolset.GetTool("CableLineCircuit"), Combobox).Items.Select(Function(i) i.Value)
+            CollectionAssert.IsSubsetOf(board.AllCircuits.ToList, circuits.ToList)
+        End Sub
+
+        <TestMethod()> Public Sub SynchroniseGivesTheCircuitThePlansPowerInKW()
+            Dim project As New ElectricalProject("Job sync", ElectricalStandard.HD384, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            For i = 1 To 2
+                project.Building.Elements.Add(New eSymbol(New Point(i, 0, 0), "") With {.Pinakas = board, .Circuit = circuit, .Power = 300})
+            Next
+            Dim dlg As New UI.frmSyncronizePanel(board, project.Building)
+            Assert.AreEqual($"{0.6:N3}", dlg.ListCircuits.Items(0).SubItems(3).Text)
+        End Sub
+
+        <TestMethod()> Public Sub PVInverterToolPlacesAnInverter()
+            Dim before = PlanProject.GetBuildingInverterSymbols.Count
+            ClickToolAt("PV_InverterTool", New Point(3, 3, 0))
+            Assert.AreEqual(before + 1, PlanProject.GetBuildingInverterSymbols.Count)
+        End Sub
+
+        <TestMethod()> Public Sub UnassignedCableLineIsDescribedByItsName()
+            Dim line As New CableLine(PlanProject.Building.ActiveFloor)
+            Assert.AreEqual("Cable line", line("English"))
+        End Sub
+    End Class
+End Namespace
