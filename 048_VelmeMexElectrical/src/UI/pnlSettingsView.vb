@@ -73,6 +73,13 @@ Namespace UI
             Grid.Refresh()
         End Sub
 
+        ''' <summary>Sets a property of the target as an edit in the grid does: an undoable change.</summary>
+        Protected Sub ChangeValue(name As String, value As Object)
+            Dim change As New UndoableChange(_Target, name, value, CallByName(_Target, name, CallType.Get), Nothing, name)
+            RaiseEvent DataChanged(New Command(change, name), Me)
+            Grid.Refresh()
+        End Sub
+
         Private Sub Grid_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs)
             If _Target Is Nothing OrElse e.ChangedItem Is Nothing OrElse e.ChangedItem.PropertyDescriptor Is Nothing Then Return
             Dim name As String = e.ChangedItem.PropertyDescriptor.Name
@@ -133,8 +140,13 @@ Namespace UI
             Public Function GetProperties(attributes() As Attribute) As PropertyDescriptorCollection Implements ICustomTypeDescriptor.GetProperties
                 Return _Properties
             End Function
+            ''' <summary>
+            ''' The subset itself (its properties read and write the target): Mono's PropertyGrid
+            ''' puts the owner in the subset's place and shows all of the owner's properties after
+            ''' a Refresh.
+            ''' </summary>
             Public Function GetPropertyOwner(pd As PropertyDescriptor) As Object Implements ICustomTypeDescriptor.GetPropertyOwner
-                Return _Target
+                Return Me
             End Function
         End Class
 
@@ -322,6 +334,20 @@ Namespace UI
             Else
                 SetTarget(_Project, "NationalStandard", "Location", "ClimateZone")
             End If
+            Dim buttonSelect As New Button With {.Name = "buttonSelectLocation", .Text = SimpleLocalization.L("Select location...", "Επιλογή τοποθεσίας..."), .Dock = DockStyle.Top, .Height = 28}
+            AddHandler buttonSelect.Click, Sub() SelectLocation()
+            Controls.Add(buttonSelect)
+        End Sub
+
+        ''' <summary>
+        ''' The location picked from the weather files library (weather_files.lib or the user's)
+        ''' becomes the project's location, with its monthly weather and radiation.
+        ''' </summary>
+        Private Sub SelectLocation()
+            Using frm As New WeatherFiles.UI.frmSelectLibWeatherFiles(WeatherFiles.UI.SelectMode.SelectCity, _Project.Units)
+                If frm.ShowDialog(Me) <> DialogResult.OK OrElse frm.SelectedLocation Is Nothing Then Return
+                ChangeValue("Location", frm.SelectedLocation)
+            End Using
         End Sub
 
         Public Overrides ReadOnly Property HelpTopic As String
