@@ -72,6 +72,13 @@ Namespace Tests
             Assert.AreEqual(before + 1, PlanProject.GetBuildingInverterSymbols.Count)
         End Sub
 
+        <TestMethod()> Public Sub SolarPageKeepsItsNamedPropertiesWhenRefreshed()
+            Dim page As New UI.pnlElectricalSolar(PlanProject)
+            page.UpdateControls()
+            Dim grid = page.Controls.OfType(Of PropertyGrid).Single
+            Assert.IsInstanceOfType(grid.SelectedObject, GetType(UI.pnlSettingsView.PropertySubset))
+        End Sub
+
         <TestMethod()> Public Sub UnassignedCableLineIsDescribedByItsName()
             Dim line As New CableLine(PlanProject.Building.ActiveFloor)
             Assert.AreEqual("Cable line", line("English"))
