@@ -88,7 +88,7 @@ Public Class PvStringEnergyOutput
 
     Private Function GetTitleTable() As Table
         'Create a table 100% wide with 1 column
-        Dim T As New Table(PageNetWidth, 100)
+        Dim T As New Table(PageNetWidth, 1)
 
         'title
         T.AddCell(_document.Title, _document.GetStyle(Style.StyleType.Title))
@@ -157,7 +157,7 @@ Public Class PvStringEnergyOutput
 
 #Region "Picture Tables"
     Private Function Get2DPicture() As Table
-        Dim T As New Table(PageNetWidth, 100)
+        Dim T As New Table(PageNetWidth, 1)
         ' The 2D sketch is drawn for the string's floor. The sketcher returns the path of a PDF
         ' that is embedded as a page image.
         Dim PdfPath As String = VelmeMex.Electrical.Sketches.PVSketcher.GetPvString2DSketchPdf(pvString, pvString.Floor)
@@ -168,7 +168,7 @@ Public Class PvStringEnergyOutput
         Return T
     End Function
     Private Function Get3DPicture() As Table
-        Dim T As New Table(PageNetWidth, 100)
+        Dim T As New Table(PageNetWidth, 1)
         Dim PdfPath As String = VelmeMex.Electrical.Sketches.PVSketcher.GetPvString3DSketchPdf(pvString)
 
         AddHeader(T, locStrings.LocalizedString("3DPicture"), 1)

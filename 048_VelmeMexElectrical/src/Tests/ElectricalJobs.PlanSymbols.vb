@@ -79,6 +79,25 @@ Namespace Tests
             Assert.IsInstanceOfType(grid.SelectedObject, GetType(UI.pnlSettingsView.PropertySubset))
         End Sub
 
+        ''' <summary>A string of ten modules in a project located in Athens, picked from weather_files.lib.</summary>
+        Private Shared Function StringInAthens(project As ElectricalProject) As PVStringFloorPlan
+            Dim library As New WeatherFiles.Libraries.WeatherFiles(VelmeMex.Libraries.LibraryType.VelmeMex, project.Units)
+            project.Location = library.Countries.SelectMany(Function(c) c.Locations.Cast(Of WeatherFiles.Location)).First(Function(l) l.Name = "Athens")
+            Return New PVStringFloorPlan(New Point(0, 0, 0), project, 10, 1)
+        End Function
+
+        <TestMethod()> Public Sub PVStringYieldsEveryMonthAtALibraryLocation()
+            Dim pv = StringInAthens(New ElectricalProject("Job PV yield", ElectricalStandard.HD384, ""))
+            Assert.IsTrue(pv.GetOutputPerMonth.Values.All(Function(kWh) kWh > 0))
+        End Sub
+
+        <TestMethod()> Public Sub PVStringReportTakesItsTables()
+            Dim project As New ElectricalProject("Job PV report", ElectricalStandard.HD384, "")
+            Dim doc As New Documents.Document("", Documents.Template.Reports, "VelmeMex", "", "", Date.Now, "", True)
+            doc.Sections.Add(New Reports.PvStringEnergyOutput(doc, StringInAthens(project), project))
+            Assert.IsTrue(doc.Sections(0).Content.Elements.Count > 0)
+        End Sub
+
         <TestMethod()> Public Sub UnassignedCableLineIsDescribedByItsName()
             Dim line As New CableLine(PlanProject.Building.ActiveFloor)
             Assert.AreEqual("Cable line", line("English"))
