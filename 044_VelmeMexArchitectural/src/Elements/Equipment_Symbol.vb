@@ -106,6 +106,16 @@ Public MustInherit Class Equipment_Symbol
     End Set
   End Property
 
+  ''' <summary> The fill's transparency in percent (0 opaque, 100 clear), as the property grid edits AlphaBlending. </summary>
+  Public Property Transparency As Double
+    Get
+      Return System.Math.Round((255 - AlphaBlending) * 100 / 255)
+    End Get
+    Set(value As Double)
+      AlphaBlending = CByte(255 - System.Math.Max(0, System.Math.Min(100, value)) * 255 / 100)
+    End Set
+  End Property
+
   ''' <summary> The room the symbol stands in; Nothing outside any room. </summary>
   Public Property Room As Room
     Get
