@@ -54,6 +54,17 @@ Namespace Tests
             CollectionAssert.IsSubsetOf(board.AllCircuits.ToList, circuits.ToList)
         End Sub
 
+        <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
+            Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
+            board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
+            Dim tool = ClickToolAt("SocketsTool", New Point(2, 2, 0))
+            Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
+            s.Pinakas = board
+            Dim pg As New VelmeMex.WindowsForms.XPropertyGrid("English")
+            tool.InitializePropertyGrid(pg, New List(Of Architectural.Elements.Element) From {s})
+            CollectionAssert.IsSubsetOf(board.AllCircuits.ToList, pg.Properties("Circuit").ComboBoxItems.Select(Function(i) i.Item).ToList)
+        End Sub
+
         <TestMethod()> Public Sub SynchroniseGivesTheCircuitThePlansPowerInKW()
             Dim project As New ElectricalProject("Job sync", ElectricalStandard.HD384, "")
             Dim board = project.PPCNode.GetSubPinakesRecursive()(0)

@@ -256,10 +256,23 @@ Namespace Tools
 
         Public Sub InitializePropertyGrid(pg As WindowsForms.XPropertyGrid, selection As List(Of Architectural.Elements.Element)) Implements Architectural.Tools.ITool.InitializePropertyGrid
             If _Equipment IsNot Nothing Then _Equipment.InitializePropertyGrid(pg, selection) : Return
-            ' One symbol shows its placement, tag and electrical data; several only what they share.
+            ' One symbol shows its placement, tag and electrical data, with the circuits of its
+            ' board to choose from; several only what they share.
             If selection.Count = 1 Then
-                pg.Initialize({"SymbolName", "Room", "Pinakas", "InsertionPoint", "Elevation", "ConnectionHeight", "Scale", "Rotation", "Color",
+                pg.Initialize({"SymbolName", "Room", "Pinakas", "Circuit", "InsertionPoint", "Elevation", "ConnectionHeight", "Scale", "Rotation", "Color",
                                "ShowTag", "Tag", "TagHeight", "Power", "IP", "LoadCategory", "SeparateRowFlag"}, True)
+                Dim symbol = TryCast(selection(0), eSymbol)
+                If symbol IsNot Nothing AndAlso pg.Properties.ContainsKey("Circuit") Then
+                    With pg.Properties("Circuit")
+                        .Category = "Cat_Electrical"
+                        .EditorType = WindowsForms.PropertiesGrid.EditorTypes.ComboBox
+                        .ComboBoxItems.Clear()
+                        .ComboBoxItems.Add(New WindowsForms.XComboItem("-", Nothing))
+                        If symbol.Pinakas IsNot Nothing Then .ComboBoxItems.AddRange(symbol.Pinakas.AllCircuits.Select(Function(c) New WindowsForms.XComboItem(c.SingleLineNo & "-" & c.Load.Name, c)))
+                        .UnboundValue = symbol.Circuit
+                        .ValueType = GetType(Circuit)
+                    End With
+                End If
             Else
                 pg.Initialize({"Elevation", "Scale", "Rotation", "Color", "ShowTag", "TagHeight"}, True)
             End If
