@@ -1167,7 +1167,7 @@ Partial Class pnlFloorHeatingSystem
         Me.labelQH.Size = New System.Drawing.Size(170, 20)
         Me.labelQH.Name = "labelQH"
         Me.labelQH.Text = ""
-        Me.labelQH.Tag = "object=FloorSystem property=kH merge=kH=@ %unit%"
+        Me.labelQH.Tag = "object=FloorSystem property=kH merge=kH=@ W/m²K"
         Me.labelQH.TabIndex = 98
         '
         'checkBoxPipeThermalPerformance
