@@ -33,6 +33,16 @@ Partial Public Class pnlZonePsychrometry
     Public Sub Localize(Language As String) Implements ILocalizable.Localize
         _xControls.Localize(Language)
         UnitT = Units.UnitConverter.GetUnitDescription(activeProject.Units.Unit_Temperature)
+        UnitW = Units.UnitConverter.GetUnitDescription(activeProject.Units.Unit_Power, True)
+        ' The designer's "xx" unit labels show the project's units, as their names say.
+        Dim unitOfLabel As New Dictionary(Of String, String) From {
+            {"LabelUnitTemperature", UnitT}, {"LabelUnitPower", UnitW}, {"LabelUnitPercent", "%"},
+            {"LabelUnitAirFlowRate", Units.UnitConverter.GetUnitDescription(activeProject.Units.Unit_AirFlowRate)},
+            {"LabelUnitAirPressureDrop", Units.UnitConverter.GetUnitDescription(activeProject.Units.Unit_AirPressureDrop)}}
+        For Each lbl In VelmeMex.WindowsForms.General.GetControls(Me).OfType(Of Label)()
+            Dim kind = unitOfLabel.Keys.FirstOrDefault(Function(k) lbl.Name.StartsWith(k))
+            If kind IsNot Nothing Then lbl.Text = unitOfLabel(kind)
+        Next
     End Sub
 
     ''' <summary>
