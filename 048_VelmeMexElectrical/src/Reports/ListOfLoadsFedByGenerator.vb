@@ -98,7 +98,6 @@ Public Class ListOfLoadsFedByGenerator : Inherits Documents.Section
                 table.AddCell(SumCircuitPower.ToString("N2"), Nothing, Drawing.Color.Empty, Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Center, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 table.AddCell("", Nothing, Drawing.Color.Empty, Documents.Style.HorizontalAlignments.Left, Documents.Style.VerticalAlignments.Center, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 table.AddCell("", Nothing, Drawing.Color.Empty, Documents.Style.HorizontalAlignments.Left, Documents.Style.VerticalAlignments.Center, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
-                table.AddCell("", Nothing, Drawing.Color.Empty, Documents.Style.HorizontalAlignments.Left, Documents.Style.VerticalAlignments.Center, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                 table.KeepTogether = True
                 ' Runs after the last cell is added because every cell draws its own borders, so
                 ' it must see all of them.

@@ -128,7 +128,7 @@ Namespace Reports
             ' There are fifteen columns: number, circuit, pipe, then twelve equal data columns.
             ' Every row added below must supply exactly fifteen cells, counting spans, or later
             ' rows shift sideways.
-            Dim pageTable As New Table(PageNetWidth, 3, 8, 17, 6, 6, 6, 6, 6, 6, 6, 6, 6, 6, 6)
+            Dim pageTable As New Table(PageNetWidth, 3, 8, 17, 6, 6, 6, 6, 6, 6, 6, 6, 6, 6, 6, 6)
 
             With pageTable
                 .Cell_ActiveStyle = _doc.GetStyle("Small")

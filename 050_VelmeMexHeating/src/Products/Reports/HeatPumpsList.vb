@@ -155,7 +155,7 @@ Namespace Products.Reports
         End Function
 
         Private Function GetIndicativePhotoTable(Family As HeatPumpTable) As Table
-            Dim t As Table = New Table(PageNetWidth, 100)
+            Dim t As Table = New Table(PageNetWidth, 1)
             With t
                 .KeepTogether = True
                 .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
@@ -169,7 +169,7 @@ Namespace Products.Reports
         End Function
 
         Private Function GetDimensionDrawingTable(Family As HeatPumpTable) As Table
-            Dim t As Table = New Table(PageNetWidth, 100)
+            Dim t As Table = New Table(PageNetWidth, 1)
             With t
                 .KeepTogether = True
                 .Cell_ActiveStyle = _Doc.GetStyle("HeaderExtraSmall")
