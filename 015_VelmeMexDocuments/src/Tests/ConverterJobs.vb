@@ -82,6 +82,19 @@ Namespace Tests
         IO.File.Delete(file)
     End Sub
 
+    ''' <summary>A symbol in the text becomes its picture in the RTF, read from Pictures/ beside the assembly.</summary>
+    <TestMethod()> Public Sub SymbolBecomesAPictureInRtf()
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Add(New Paragraph("Sum " & SpecialCharacter.Insert(Symbol.Summation), doc.PlainStyle))
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".rtf")
+        Dim converter As New RTFConverter(False)
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+        StringAssert.Contains(IO.File.ReadAllText(file), "\pict")
+        IO.File.Delete(file)
+    End Sub
+
     <TestMethod()> Public Sub HtmlBecomesElements()
         Dim doc As New Document("test", Template.Reports("", Nothing))
         Dim elements = New HTMLParser(doc).ParseHtml("<h2>Heating</h2><p>Load <b>Q = 1,45 kW</b></p><page></page>").ToList()

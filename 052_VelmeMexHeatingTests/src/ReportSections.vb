@@ -1,0 +1,35 @@
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+
+''' <summary>
+''' Report sections of the Reports tab whose tables must fill every column they declare, or the
+''' document refuses them (Table.Verify, AddCell).
+''' </summary>
+<TestClass()> Public Class ReportSections
+
+    <ClassInitialize()> Public Shared Sub Init(testContext As TestContext)
+        VelmeMex.Tests.TestBed.Initialize(testContext, True)
+    End Sub
+
+    <TestInitialize()> Public Sub TestInitialize()
+        VelmeMex.Heating.Tests.Abbreviations.Reset()
+        VelmeMex.Heating.Tests.Abbreviations.TestInitialize()
+    End Sub
+
+    ''' <summary>The heat pump families of the template fill their data sheet, photo and drawing tables included.</summary>
+    <TestMethod()> Public Sub HeatPumpsList_FillsItsTables()
+        Dim families = prjh.GetProductTables(VelmeMex.Products.Categories.HeatPump).ToList
+        Assert.IsTrue(families.Any)
+        Dim report As New VelmeMex.Heating.Products.Reports.HeatPumpsList(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), families)
+        report.FillContent()
+        Assert.IsTrue(report.Content.Elements.OfType(Of VelmeMex.Documents.Table).Count >= 6)
+    End Sub
+
+    ''' <summary>A manifold's table of hydronic circuits holds its fifteen columns: the pressure-drop heading spans the last five.</summary>
+    <TestMethod()> Public Sub OnePipeCircuits_ManifoldTableHasFifteenColumns()
+        Dim report As New VelmeMex.Heating.Reports.OnePipeCircuits(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), prjh)
+        Dim table = report.GetBody2Table(AddManifold(2, 2))
+        Assert.AreEqual(15, table.NumberOfColumns)
+        table.Verify()
+    End Sub
+
+End Class
