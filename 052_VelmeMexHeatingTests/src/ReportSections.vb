@@ -32,4 +32,10 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         table.Verify()
     End Sub
 
+    ''' <summary>A project that never set the buffer-tank break lists its branches without it.</summary>
+    <TestMethod()> Public Sub BranchesSourceToEmitter_NoBreakOnBufferTanksUnlessSet()
+        Dim report As New VelmeMex.Heating.Reports.ListOfBranchesSourceToEmitter(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), prjh)
+        Assert.IsFalse(report.BreakToBufferTank)
+    End Sub
+
 End Class

@@ -53,8 +53,9 @@ Namespace Reports
 		Public ReadOnly Property BreakToBufferTank As Boolean
 			Get
 				' The setting is stored as text, and only the exact string "True" enables the
-				' buffer-tank break.
-				Return _project.ReportSettings.OtherSettings(BreakOnBufferTanksSettingKey) = "True"
+				' buffer-tank break; a project that never set it has no entry.
+				Dim value As String = Nothing
+				Return _project.ReportSettings.OtherSettings.TryGetValue(BreakOnBufferTanksSettingKey, value) AndAlso value = "True"
 			End Get
 		End Property
 		Public Const BreakOnBufferTanksSettingKey As String = "ListOfBranchesSourceToEmitter_BreakOnBufferTanks"
