@@ -207,7 +207,8 @@ namespace Infragistics.Win.UltraWinTree
         public string ToolTipText { get; set; }
         public object Tag { get; set; }
         public bool BeginEdit() { var t = Node.Control; if (t == null) return false; t.ActiveCell = this; return t.EnterCellEdit(this); }
-        public bool EndEdit(bool cancel) { IsInEditMode = false; return true; }
+        /// <summary>Ends the cell's edit, keeping what was typed unless cancel; asked while the edit starts, it keeps the edit from starting.</summary>
+        public bool EndEdit(bool cancel) { var t = Node.Control; if (t == null || !IsInEditMode) { IsInEditMode = false; t?.EndWhileEntering(this); return true; } return t.ExitCellEdit(this, cancel); }
         public void Activate() { var t = Node.Control; if (t != null) t.ActiveCell = this; }
         public UIElement GetUIElement() { return new UltraTreeNodeCellUIElement(this); }
     }
@@ -565,7 +566,8 @@ namespace Infragistics.Win.UltraWinTree
             set
             {
                 if (_activeCell == value) return;
-                if (value != null) { var e = new BeforeCellActivateEventArgs(value); BeforeCellActivate?.Invoke(this, e); if (e.Cancel) return; ActiveNode = value.Node; }
+                // The cell's node is activated first, so BeforeCellActivate sees it as the active node.
+                if (value != null) { ActiveNode = value.Node; var e = new BeforeCellActivateEventArgs(value); BeforeCellActivate?.Invoke(this, e); if (e.Cancel) return; }
                 _activeCell = value;
                 if (value != null) AfterCellActivate?.Invoke(this, new CellEventArgs(value));
             }
@@ -642,13 +644,19 @@ namespace Infragistics.Win.UltraWinTree
         }
         internal bool EnterCellEdit(UltraTreeNodeCell cell)
         {
+            if (cell.IsInEditMode) return true;
             var e = new BeforeCellEnterEditModeEventArgs(cell);
-            BeforeCellEnterEditMode?.Invoke(this, e);
-            if (e.Cancel) return false;
+            _entering = cell; _endedWhileEntering = false;
+            try { BeforeCellEnterEditMode?.Invoke(this, e); } finally { _entering = null; }
+            if (e.Cancel || _endedWhileEntering) return false;
             cell.IsInEditMode = true;
             AfterCellEnterEditMode?.Invoke(this, new NodeEventArgs(cell.Node));
+            ShowCellEditor(cell);
             return true;
         }
+        UltraTreeNodeCell _entering;
+        bool _endedWhileEntering;
+        internal void EndWhileEntering(UltraTreeNodeCell cell) { if (_entering == cell) _endedWhileEntering = true; }
         internal void CommitCellEdit(UltraTreeNodeCell cell)
         {
             var editor = cell.EditorResolved;
@@ -659,7 +667,11 @@ namespace Infragistics.Win.UltraWinTree
             var e = new BeforeCellExitEditModeEventArgs(cell, cancel, false);
             BeforeCellExitEditMode?.Invoke(this, e);
             if (e.Cancel) return false;
+            // Leaving the edit keeps the editor's value in the cell, unless it is cancelled.
+            if (!cancel && e.ApplyChanges) CommitCellEdit(cell);
             cell.IsInEditMode = false;
+            cell.EditorResolved.IsInEditMode = false;
+            HideCellEditor(cell);
             AfterCellExitEditMode?.Invoke(this, new AfterCellExitEditModeEventArgs(cell));
             return true;
         }
@@ -678,6 +690,88 @@ namespace Infragistics.Win.UltraWinTree
         {
             node.Control = this;
             foreach (var c in node.Nodes) Adopt(c);
+        }
+        #endregion
+
+        #region Editing on screen
+        Control _editControl;
+        TextBox _textBox;
+        bool _leaving;
+
+        /// <summary>
+        /// A click on a node whose click action is EditCell edits its editable cell, as the tree's cells do (the
+        /// label shows the node's cells side by side, so the click edits the first editable one).
+        /// </summary>
+        protected override void OnNodeMouseClick(TreeNodeMouseClickEventArgs e)
+        {
+            base.OnNodeMouseClick(e);
+            if (e.Button != MouseButtons.Left || !(e.Node?.Tag is UltraTreeNode n)) return;
+            var action = n.Override.CellClickAction != CellClickAction.Default ? n.Override.CellClickAction : Override.CellClickAction;
+            if (action != CellClickAction.EditCell && action != CellClickAction.EditCellAndSelectText) return;
+            var cell = n.Cells.FirstOrDefault(c => c.Column.Visible && CellEditResolved(c) == AllowCellEdit.Full);
+            cell?.BeginEdit();
+        }
+        AllowCellEdit CellEditResolved(UltraTreeNodeCell c)
+        {
+            return c.AllowEdit != AllowCellEdit.Default ? c.AllowEdit : c.Column.AllowCellEdit != AllowCellEdit.Default ? c.Column.AllowCellEdit : ColumnSettings.AllowCellEdit;
+        }
+
+        /// <summary>Puts the cell's editor over the cell: the control it belongs to (a text box or a combo), or a text box of the tree.</summary>
+        void ShowCellEditor(UltraTreeNodeCell cell)
+        {
+            if (!IsHandleCreated || !_shown.TryGetValue(cell.Node, out var tn)) return;
+            var editor = cell.EditorResolved;
+            editor.Value = cell.Value;
+            editor.IsInEditMode = true;
+            var c = editor.ExternalControl ?? (_textBox = _textBox ?? new TextBox());
+            if (c is UltraWinEditors.UltraComboEditor combo) { combo.Sync(); combo.Value = cell.Value; combo.ValueChanged += EditorComboChanged; }
+            else if (c is UltraWinEditors.UltraTextEditor te) te.Value = cell.Value;
+            else c.Text = cell.Text;
+            var before = cell.Node.ColumnSetResolved.Columns.TakeWhile(k => k != cell.Column).Where(k => k.Visible).Select(k => cell.Node.Cells[k].Text).Where(t => t.Length > 0).Select(t => t + "  |  ");
+            int x = tn.Bounds.Left + TextRenderer.MeasureText(string.Concat(before), Font).Width;
+            c.Bounds = new Rectangle(x, tn.Bounds.Top, Math.Max(80, ClientSize.Width - x), c.Height);
+            c.KeyDown += EditorKeyDown;
+            c.Leave += EditorLeave;
+            _editControl = c;
+            Controls.Add(c);
+            c.Focus();
+        }
+        void HideCellEditor(UltraTreeNodeCell cell)
+        {
+            var c = _editControl;
+            if (c == null) return;
+            _editControl = null;
+            c.KeyDown -= EditorKeyDown;
+            c.Leave -= EditorLeave;
+            if (c is UltraWinEditors.UltraComboEditor combo) combo.ValueChanged -= EditorComboChanged;
+            bool keepFocus = c.Focused && !_leaving;
+            Controls.Remove(c);
+            if (keepFocus && !IsDisposed) Focus();
+        }
+        UltraTreeNodeCell EditedCell { get { return _activeCell != null && _activeCell.IsInEditMode && _editControl != null ? _activeCell : null; } }
+        void EditorComboChanged(object sender, EventArgs e)
+        {
+            // A choice from the list is the cell's new value at once (CellValueChanged).
+            var cell = EditedCell;
+            if (cell == null) return;
+            cell.EditorResolved.Value = ((UltraWinEditors.UltraComboEditor)sender).Value;
+            cell.Value = cell.EditorResolved.Value;
+        }
+        void EditorKeyDown(object sender, KeyEventArgs e)
+        {
+            var cell = EditedCell;
+            if (cell == null || e.Handled || (e.KeyCode != Keys.Enter && e.KeyCode != Keys.Escape)) return;
+            if (sender == _textBox) cell.EditorResolved.Value = _textBox.Text;
+            e.Handled = e.SuppressKeyPress = true;
+            ExitCellEdit(cell, e.KeyCode == Keys.Escape);
+        }
+        void EditorLeave(object sender, EventArgs e)
+        {
+            var cell = EditedCell;
+            if (cell == null) return;
+            if (sender == _textBox) cell.EditorResolved.Value = _textBox.Text;
+            _leaving = true;
+            try { ExitCellEdit(cell, false); } finally { _leaving = false; }
         }
         #endregion
 

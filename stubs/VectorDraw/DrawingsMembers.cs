@@ -570,7 +570,6 @@ namespace VectorDraw.Professional.vdCollections
             var d = FindName(name);
             if (d != null) return d;
             d = new vdImageDef(Owner) { Name = name, FileName = fileName };
-            if (File.Exists(fileName)) { try { d.Image = Image.FromFile(fileName); } catch (OutOfMemoryException) { } }
             AddItem(d);
             return d;
         }

@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.IO;
 using System.Linq;
 using VectorDraw.Geometry;
 using VectorDraw.Professional.Constants;
@@ -739,7 +740,13 @@ namespace VectorDraw.Professional.vdPrimaries
         public vdImageDef() { }
         public vdImageDef(vdDocument doc) { SetUnRegisterDocument(doc); }
         public string Name { get; set; } = "";
-        public string FileName { get; set; } = "";
+        string _fileName = "";
+        /// <summary>The image file; setting it loads the image the file holds (none when it cannot be read).</summary>
+        public string FileName
+        {
+            get { return _fileName; }
+            set { _fileName = value ?? ""; Image = null; if (File.Exists(_fileName)) { try { Image = Image.FromFile(_fileName); } catch (OutOfMemoryException) { } } }
+        }
         public Image Image { get; set; }
     }
 }
