@@ -394,14 +394,13 @@ namespace VectorDraw.Professional.vdFigures
 
     public partial class vdImage
     {
-        /// <summary>The image at insertion, its width scale times the image's width in pixels, turned by rotation (radians).</summary>
+        /// <summary>The image at insertion, scale (its ImageScale) wide, turned by rotation (radians).</summary>
         public vdImage(vdDocument doc, vdImageDef imageDef, gPoint insertion, double scale, double rotation) : this(doc)
         {
             ImageDefinition = imageDef;
             InsertionPoint = new gPoint(insertion);
             Rotation = rotation;
-            Width = (imageDef?.Width ?? 0) * scale;
-            Height = (imageDef?.Height ?? 0) * scale;
+            ImageScale = scale;
         }
     }
 }
