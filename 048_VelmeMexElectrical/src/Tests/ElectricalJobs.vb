@@ -201,6 +201,37 @@ Namespace Tests
             Assert.IsFalse(grid.DisplayLayout.Bands(1).Columns("Circuit.Cable.Dumax").Hidden)
         End Sub
 
+        <TestMethod()> Public Sub CircuitsViewUserSelectionClearsTheCircuitRowsTheCodeSelected()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim rows = grid.Rows(0).ChildBands(0).Rows
+            ' The code selects the first circuit (as after an edit), then the user clicks the second.
+            Dim first = CType(rows(0).ListObject, UI.CircuitRow).Circuit
+            circuits.SelectBusBarElement(first, New List(Of BusbarElement) From {first})
+            Dim view As DataGridView = grid
+            view.ClearSelection()
+            view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is rows(1)).Selected = True
+            Assert.IsFalse(rows(0).Selected)
+        End Sub
+
+        <TestMethod()> Public Sub LuminaireModelsFirstClickOnARow()
+            ' The models grid reads its active row when a cell is activated.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, VelmeMex.Products.IProjectWithProducts)
+            Dim model = project.GetProductTables(VelmeMex.Products.Categories.Luminaires).SelectMany(Function(t) t.Models).First()
+            Dim products As New VelmeMex.Products.UI.pnlProjectProducts(New TreeView, project)
+            products.CurrentModel = model
+            Dim grid = CType(products.Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            grid.ActiveRow = Nothing
+            grid.ActiveCell = grid.Rows(0).Cells(0)
+            Assert.AreSame(grid.Rows(0), grid.ActiveRow)
+        End Sub
+
         <TestMethod()> Public Sub IncomerViewOpens()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

@@ -1,0 +1,32 @@
+Imports System.Windows.Forms
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports Infragistics.Win.UltraWinTree
+
+Namespace XControls.Tests
+<TestClass()> Public Class PropertiesGridEditing
+
+    ''' <summary>
+    ''' A click on an editable property puts its editor over the value; what is typed there is kept
+    ''' in the bound object when the edit ends.
+    ''' </summary>
+    <TestMethod()> Public Sub ClickOnAValueEditsIt()
+        Dim obj As New ObjWithProperty(Of String)("old")
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Dock = DockStyle.Fill}
+        grid.InitializeProperties({New PropertiesGrid.PropData("MyProperty", False, "My property", eControlType:=PropertiesGrid.EditorTypes.Text)})
+        grid.Source = obj
+        Using form As New Form
+            form.Controls.Add(grid)
+            form.Show()
+            Application.DoEvents()
+            Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+            Dim node = CType(tree, System.Windows.Forms.TreeView).Nodes.Cast(Of TreeNode).Single(Function(n) CType(n.Tag, UltraTreeNode).Key = "MyProperty")
+            ' The click as the tree control raises it.
+            GetType(System.Windows.Forms.TreeView).GetMethod("OnNodeMouseClick", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(tree, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, node.Bounds.Right - 2, node.Bounds.Top + 2)})
+            tree.Controls.OfType(Of TextBox).Single().Text = "new"
+            grid.EndActiveEdit(True)
+        End Using
+        Assert.AreEqual("new", obj.MyProperty)
+    End Sub
+
+End Class
+End Namespace
