@@ -664,7 +664,7 @@ namespace Infragistics.Win.UltraWinTree
         }
         internal bool ExitCellEdit(UltraTreeNodeCell cell, bool cancel)
         {
-            var e = new BeforeCellExitEditModeEventArgs(cell, cancel, false);
+            var e = new BeforeCellExitEditModeEventArgs(cell, cancel, false) { ApplyChanges = !cancel };
             BeforeCellExitEditMode?.Invoke(this, e);
             if (e.Cancel) return false;
             // Leaving the edit keeps the editor's value in the cell, unless it is cancelled.
