@@ -220,6 +220,15 @@ Namespace Tests
             Assert.IsFalse(rows(0).Selected)
         End Sub
 
+        <TestMethod()> Public Sub LOMViewHeadsItsColumns()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewLOM")
+            Dim grid = CType(CType(dist.ActiveInterface, Control).Controls.Find("GridLOM", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            ' The captions come from the panel's strings (grid name and column key).
+            Assert.AreEqual("Designation", grid.DisplayLayout.Bands(0).Columns("Designation").Header.Caption)
+        End Sub
+
         <TestMethod()> Public Sub LuminaireModelsFirstClickOnARow()
             ' The models grid reads its active row when a cell is activated.
             Dim project = CType(VelmeMex.Tests.TestBed.Current.project, VelmeMex.Products.IProjectWithProducts)
