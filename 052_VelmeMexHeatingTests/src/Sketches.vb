@@ -42,6 +42,23 @@ Public Class Sketches
     End Sub
 
     <TestMethod()>
+    Public Sub FCU_SelectedShowsItsProperties()
+        Dim frm As frmProjectMain = TestBed.Current.mainForm
+        frm.ClickRibbonTab("TabModel")
+        frm.ClickRibbonButton("FCUTool")
+        Dim pnlBM = TryCast(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
+        Architectural.Tests.Abbreviations.bld.Elements.Clear()
+        pnlBM.Editor2dClick(0, 0)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Last
+        frm.ClickRibbonButton("ArrowTool")
+        pnlBM.Editor2dClick(fcu.BoundingBox.Center)
+        ' Selecting it fills the property grid without an exception, and drawing goes on.
+        frm.ClickRibbonButton("FCUTool")
+        pnlBM.Editor2dClick(3, 0)
+        Assert.AreEqual(2, Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Count)
+    End Sub
+
+    <TestMethod()>
     Public Sub TagTextAngle()
     End Sub
 

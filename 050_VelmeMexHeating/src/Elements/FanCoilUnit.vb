@@ -298,6 +298,115 @@ Public Class FanCoilUnit
         End Get
     End Property
 
+    Public ReadOnly Property FanAirFlow As String
+        Get
+            Return If(Model?.GetFanAirFlow(FanSpeed, Project.Units.Unit_AirFlowRate), "-")
+        End Get
+    End Property
+
+    Public ReadOnly Property SoundPressureLevel As String
+        Get
+            Return If(Model?.GetSoundPressureLevel(FanSpeed), "-")
+        End Get
+    End Property
+
+    Public ReadOnly Property SoundPowerLevel As String
+        Get
+            Return If(Model?.GetSoundPowerLevel(FanSpeed), "-")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The unit's air flow at its fan speed (the highest when no speed is set).
+    ''' </summary>
+    Private ReadOnly Property AirFlow As Double
+        Get
+            If Model Is Nothing Then Return 0
+            Select Case FanSpeed
+                Case FCUFanSpeed.Low : Return Model.Air_Flow1
+                Case FCUFanSpeed.Medium : Return Model.Air_Flow2
+                Case Else : Return Model.Air_Flow3
+            End Select
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The ducts joining the unit to diffusers of the given operation.
+    ''' </summary>
+    Private Function AirDucts(operation As DiffuserOperation) As List(Of ConnectionPipe)
+        If Building Is Nothing Then Return New List(Of ConnectionPipe)
+        Return Building.Elements.OfType(Of ConnectionPipe).Where(
+            Function(p) (p.FromElement Is Me AndAlso p.ToAirDiffuser?.Operation = operation) OrElse
+                        (p.ToElement Is Me AndAlso p.FromAirDiffuser?.Operation = operation)).ToList
+    End Function
+
+    Private Function ConnectedDiffuser(operation As DiffuserOperation) As AirDiffuser
+        Dim duct = AirDucts(operation).FirstOrDefault
+        If duct Is Nothing Then Return Nothing
+        Return If(duct.FromElement Is Me, duct.ToAirDiffuser, duct.FromAirDiffuser)
+    End Function
+
+    ''' <summary>
+    ''' The return air diffuser a duct joins to the unit's inlet, or Nothing.
+    ''' </summary>
+    Public ReadOnly Property ConnectedToReturnAirDiffuser As AirDiffuser
+        Get
+            Return ConnectedDiffuser(DiffuserOperation.ReturnAir)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The supply air diffuser a duct joins to the unit's outlet, or Nothing.
+    ''' </summary>
+    Public ReadOnly Property ConnectedToSupplyAirDiffuser As AirDiffuser
+        Get
+            Return ConnectedDiffuser(DiffuserOperation.SupplyAir)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The air pressure drops of the diffusers (their model's at the unit's air flow) and of the
+    ''' flexible ducts (their length by the project's flexible duct friction loss).
+    ''' </summary>
+    Public ReadOnly Property DpAir_ReturnDiffuser As Double
+        Get
+            Return If(ConnectedToReturnAirDiffuser?.Model?.GetDptByInterpolation(AirFlow), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property DpAir_ReturnDuct As Double
+        Get
+            Return AirDucts(DiffuserOperation.ReturnAir).Sum(Function(p) p.Length) * Project.PipeSettings.FlexibleDuctAirFrictionLoss
+        End Get
+    End Property
+
+    Public ReadOnly Property DpAir_SupplyDiffuser As Double
+        Get
+            Return If(ConnectedToSupplyAirDiffuser?.Model?.GetDptByInterpolation(AirFlow), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property DpAir_SupplyDuct As Double
+        Get
+            Return AirDucts(DiffuserOperation.SupplyAir).Sum(Function(p) p.Length) * Project.PipeSettings.FlexibleDuctAirFrictionLoss
+        End Get
+    End Property
+
+    Public ReadOnly Property DpAir_Total As Double
+        Get
+            Return DpAir_ReturnDiffuser + DpAir_ReturnDuct + DpAir_SupplyDiffuser + DpAir_SupplyDuct
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The external static pressure the fan must give: the air side's total pressure drop.
+    ''' </summary>
+    Public ReadOnly Property FanStaticPressure As Double
+        Get
+            Return DpAir_Total
+        End Get
+    End Property
+
 #End Region
 
 #Region "Heating and cooling"
@@ -428,6 +537,63 @@ Public Class FanCoilUnit
     End Property
 
     ''' <summary>
+    ''' The project's heating water temperature drop of the fan coil units [K].
+    ''' </summary>
+    Public ReadOnly Property Sigma_H As Double
+        Get
+            Return Project.HeatingSettings.Sigma_H_FCU
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The project's chilled water temperature rise of the fan coil units [K].
+    ''' </summary>
+    Public ReadOnly Property Sigma_C As Double
+        Get
+            Return Project.HeatingSettings.Sigma_C_FCU
+        End Get
+    End Property
+
+    Public ReadOnly Property RoomQnCS As Double
+        Get
+            Return If(Room?.QnCS, 0)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The water flow that carries the unit's share of the room's total cooling load at the
+    ''' chilled water temperature rise, in the circuit flow unit.
+    ''' </summary>
+    Public ReadOnly Property Gwc_C_FromRoom As Double
+        Get
+            If Sigma_C <= 0 Then Return 0
+            Dim g = Piping.Calculations.Hydraulics.FindWaterFlowRate(ROOM_QnCT_PERCENT / 100 * RoomQnCT, Sigma_C)
+            Return Units.UnitConverter.Convert(g, 2401, Project.Units.Unit_CircuitWaterFlowRate)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The water flow the model's rating gives in cooling, in the circuit flow unit.
+    ''' </summary>
+    Public ReadOnly Property Gwc_C_FromModel As Double
+        Get
+            Return If(Model?.GetGwc_C(FanSpeed, CoolingWaterTemperature, Project.Units), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property Pc_CTText As String
+        Get
+            Return $"{QnCT:N0} {UnitW}"
+        End Get
+    End Property
+
+    Public ReadOnly Property Pc_CSText As String
+        Get
+            Return $"{QnCS:N0} {UnitW}"
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The water flow: the user's value, the room's or the model's, as GwDesignMode says.
     ''' </summary>
     Public Overrides Property G() As Double
@@ -461,6 +627,58 @@ Public Class FanCoilUnit
     Public Overrides ReadOnly Property PD_without_valves As Double
         Get
             Return Units.UnitConverter.Convert(Dpwc_H, VelmeMex.Units.WaterPressureDrop.kPa, Project.Units.Unit_WaterPressureDrop)
+        End Get
+    End Property
+
+    Public ReadOnly Property Pn_CT_7_12 As String
+        Get
+            Return If(Model?.getPn_CT_7_12(FanSpeed, Project.Units.Unit_Power), "-")
+        End Get
+    End Property
+
+    Public ReadOnly Property Pn_CS_7_12 As String
+        Get
+            Return If(Model?.GetPn_CS_7_12(FanSpeed, Project.Units.Unit_Power), "-")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The rated water flows at the fan speed, in the circuit flow unit, and the rated water
+    ''' pressure drops [kPa].
+    ''' </summary>
+    Public ReadOnly Property Gwn_C_7_12 As Double
+        Get
+            Return If(Model?.GetGwn_C_7_12_ConvertToCircuitFlowRate(FanSpeed, Project.Units), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property Dpn_C_7_12 As Double
+        Get
+            Return If(Model?.GetDpn_C_7_12(FanSpeed), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property Gwn_H_50_45 As Double
+        Get
+            Return If(Model?.GetGwn_H_50_45_ConvertToCircuitFlowRate(FanSpeed, Project.Units), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property Dpn_H_50_45 As Double
+        Get
+            Return If(Model?.GetDpn_H_50_45(FanSpeed), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property Gwn_H_70_60 As Double
+        Get
+            Return If(Model?.GetGwn_H_70_60_ConvertToCircuitFlowRate(FanSpeed, Project.Units), 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property Dpn_H_70_60 As Double
+        Get
+            Return If(Model?.GetDpn_H_70_60(FanSpeed), 0)
         End Get
     End Property
 
