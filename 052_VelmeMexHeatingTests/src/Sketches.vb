@@ -59,6 +59,23 @@ Public Class Sketches
     End Sub
 
     <TestMethod()>
+    Public Sub HydronicNetworkTab_DrawsTheHeatingTree()
+        Dim frm As frmProjectMain = TestBed.Current.mainForm
+        frm.ClickRibbonTab("TabModel")
+        Architectural.Tests.Abbreviations.bld.Elements.Clear()
+        Abbreviations.AddManifold(0, 0)
+        ' The tab shown on a form of its own, so that it loads and draws.
+        Dim pnl As New VelmeMex.Piping.UI.pnlHydronicNetwork(CType(TestBed.Current.project, HeatingProject))
+        Using f As New System.Windows.Forms.Form
+            f.Controls.Add(pnl)
+            f.Show()
+            pnl.Action("refresh")
+            Dim vd = CType(pnl.Controls.Find("vdHydronic", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
+            Assert.IsTrue(vd.ActiveDocument.Model.Entities.Count > 0)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub TagTextAngle()
     End Sub
 

@@ -26,6 +26,8 @@ Public Class pnlHydronicNetwork
         TextBox1.Dock = DockStyle.Fill
 
         _Project = project
+        ' HeatingDesign (application id 22) builds its tree of heating roots (as the riser draws).
+        If Applications.Application.Current.Id = 22 Then _ActiveFluid = Piping.Elements.PipeRunningFluid.Heating
 
         ' Global VectorDraw settings are applied once, at construction.
         VdInit.SetGlobalProperties(vdHydronic)
