@@ -553,6 +553,27 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreEqual(2, fitS.Count)
     End Sub
 
+    <TestMethod()> Public Sub HeatPumpPipedToManifoldPrimaryPorts()
+        TestInitialize()
+
+        Dim hp = Abbreviations.AddHeatPumpMono(New Point(-3, 0))
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Dim hpt = hp.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).First
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(hpt)
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedPrimaryPortsPairedPoint)
+        Dim radiator = Abbreviations.AddRadiator(3, 4)
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+        Architectural.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+
+        ' The heat pump's route runs to the manifold and carries the manifold's flow.
+        Dim hpRoute = Architectural.Tests.Abbreviations.bld.GetPipes.First(Function(p) p.FromElement Is hp).PipeRoute
+        Assert.AreSame(manifold, hpRoute.ToElement)
+        Assert.IsTrue(radiator.PipeRoute.G > 0)
+        Assert.AreEqual(radiator.PipeRoute.G, hpRoute.G, 0.00001)
+    End Sub
+
     <TestMethod()> Public Sub UmbrellaRadiatorNetworkWith4Radiators()
         TestInitialize()
 

@@ -43,11 +43,11 @@ Public Class Sketches
 
     <TestMethod()>
     Public Sub FCU_SelectedShowsItsProperties()
+        Abbreviations.TestInitialize()
         Dim frm As frmProjectMain = TestBed.Current.mainForm
         frm.ClickRibbonTab("TabModel")
         frm.ClickRibbonButton("FCUTool")
         Dim pnlBM = TryCast(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
-        Architectural.Tests.Abbreviations.bld.Elements.Clear()
         pnlBM.Editor2dClick(0, 0)
         Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Last
         frm.ClickRibbonButton("ArrowTool")
@@ -62,7 +62,7 @@ Public Class Sketches
     Public Sub HydronicNetworkTab_DrawsTheHeatingTree()
         Dim frm As frmProjectMain = TestBed.Current.mainForm
         frm.ClickRibbonTab("TabModel")
-        Architectural.Tests.Abbreviations.bld.Elements.Clear()
+        Abbreviations.TestInitialize()
         Abbreviations.AddManifold(0, 0)
         ' The tab shown on a form of its own, so that it loads and draws.
         Dim pnl As New VelmeMex.Piping.UI.pnlHydronicNetwork(CType(TestBed.Current.project, HeatingProject))
@@ -73,6 +73,18 @@ Public Class Sketches
             Dim vd = CType(pnl.Controls.Find("vdHydronic", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
             Assert.IsTrue(vd.ActiveDocument.Model.Entities.Count > 0)
         End Using
+    End Sub
+
+    <TestMethod()>
+    Public Sub ObjectsLegendSettings_ResketchTheLegends()
+        Abbreviations.TestInitialize()
+        Dim radiator = Abbreviations.AddRadiator(0, 0)
+        Dim tools As New Heating.Tools.HeatingExtraTools(CType(TestBed.Current.project, HeatingProject))
+        Dim resketched As New List(Of Architectural.Elements.Element)
+        AddHandler tools.ResketchElements, Sub(elements) resketched.AddRange(elements)
+        tools.ResketchObjectsAfterProjectLegendSettings()
+        tools.ResketchElementsAfterCalculation()
+        Assert.AreEqual(2, resketched.Where(Function(e) e Is radiator).Count)
     End Sub
 
     <TestMethod()>

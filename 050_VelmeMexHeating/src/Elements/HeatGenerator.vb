@@ -840,6 +840,9 @@ Namespace Elements
             ' The inlet takes the heating water return and the outlet gives the supply, whatever medium
             ' the model names its ports with (Water/Gas, Water/Steam), so the two pair up.
             pwp.PortOnElement.PipeFluid = PipeRunningFluid.HeatingWaterReturn : psp.PortOnElement.PipeFluid = PipeRunningFluid.HeatingWaterSupply
+            ' Both are heat generator ports, whatever kind the model gives them, so pipes join them to
+            ' the ports a heat generator may connect to (a manifold's primary ports, a buffer tank).
+            pwp.PortOnElement.ConnectionType = ConnectionPort.ConnectionTypes.HeatGenerator : psp.PortOnElement.ConnectionType = ConnectionPort.ConnectionTypes.HeatGenerator
             ' The outlet link is paired with the inlet link only when CanBePairedWith allows it.
             If pwp.CanBePairedWith(psp) Then psp.Pair = pwp
             ' The inlet link goes in first, and GetPipeLink returns the first link whose port

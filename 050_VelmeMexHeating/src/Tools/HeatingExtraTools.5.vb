@@ -84,7 +84,8 @@ Namespace Tools
 
 		Private Function GetObjectsToResketchAfterProjectLegendSettings() As IEnumerable(Of Element)
 
-			Dim rads = Building.Elements.OfType(Of Radiator)
+			' Typed as elements, so the lists of other kinds join it.
+			Dim rads As IEnumerable(Of Element) = Building.Elements.OfType(Of Radiator)
 			Dim ucs = Building.Elements.OfType(Of UnderfloorCircuit)
 			Dim fans = Building.Elements.OfType(Of FanCoilUnit)
 			Dim boilers = Building.Elements.OfType(Of DHWBoiler)
@@ -112,7 +113,7 @@ Namespace Tools
 
 			'---Re-generate graphics of the active floor
 			Dim FloorElements = Building.Elements.Where(Function(e) e.Floor Is Building.ActiveFloor)
-			Dim rads = FloorElements.OfType(Of Radiator)
+			Dim rads As IEnumerable(Of Element) = FloorElements.OfType(Of Radiator)
 			Dim ucs = FloorElements.OfType(Of UnderfloorCircuit)
 			Dim mfs = FloorElements.OfType(Of Manifold)
 			Dim fans = FloorElements.OfType(Of FanCoilUnit)
