@@ -19,6 +19,17 @@ Imports VelmeMex.Piping
     End Sub
 
     <TestMethod()>
+    Public Sub PipeTag_ShowsTheOuterDiameter()
+        Dim m As VelmeMex.Piping.Elements.Manifold = AddManifold(0, 0)
+        Dim rad As Heating.Elements.Radiator = AddRadiator(3, 4)
+        ClickDoublePipeTool()
+        Click(m.GetFirstUnconnectedSecondaryPortsPairedPoint, Keys.None)
+        Click(rad.GetUnconnectedDoublePipeConnectionPoint, Keys.None)
+        Dim pipe = bld.Elements.OfType(Of Heating.Elements.ConnectionPipe)().First
+        StringAssert.Contains(pipe.TagText, $"Ø{pipe.PipeRoute.Model.D1}x")
+    End Sub
+
+    <TestMethod()>
     Public Sub PipesTagsDoNotCollideWithPipes()
 
         ' create manifold and radiators
