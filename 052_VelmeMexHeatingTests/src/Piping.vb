@@ -574,6 +574,22 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreEqual(radiator.PipeRoute.G, hpRoute.G, 0.00001)
     End Sub
 
+    <TestMethod()> Public Sub BoilerRoomManifold_TakesAHeatPumpsPipes()
+        TestInitialize()
+
+        Dim hp = Abbreviations.AddHeatPumpMono(New Point(-3, 0))
+        Architectural.Tests.Abbreviations.ClickTool("MainManifold")
+        Architectural.Tests.Abbreviations.Click(New Point(0, 0))
+        Dim manifold = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Manifold).Last
+        Dim primary = manifold.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).
+            First(Function(p) p.ElementType = VelmeMex.Piping.Products.ConnectionPort.ConnectionTypes.MainManifold_PrimaryPorts)
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(hp.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).First)
+        Architectural.Tests.Abbreviations.Click(primary)
+
+        Assert.IsTrue(Architectural.Tests.Abbreviations.bld.GetPipes.Any(Function(p) p.ToElement Is manifold OrElse p.FromElement Is manifold))
+    End Sub
+
     <TestMethod()> Public Sub UmbrellaRadiatorNetworkWith4Radiators()
         TestInitialize()
 
