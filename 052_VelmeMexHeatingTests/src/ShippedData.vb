@@ -53,6 +53,19 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' The template's DX, diffuser and circulator tables hold named, rated models; a diffuser has
+    ''' a spigot for its duct.
+    ''' </summary>
+    <TestMethod()> Public Sub DXDiffuserAndPumpModels_AreNamedAndRated()
+        Dim splits = prjh.DXSplitSystems.SelectMany(Function(t) t.Models.Cast(Of VelmeMex.Heating.Products.DXAirConditionerSplitSystemModel))
+        Dim diffusers = prjh.AirDiffusers.SelectMany(Function(t) t.Models.Cast(Of VelmeMex.Heating.Products.AirDiffuserModel))
+        Dim pumps = prjh.Pumps.SelectMany(Function(t) t.Models.Cast(Of VelmeMex.Piping.Products.PumpModel))
+        Assert.IsTrue(splits.Count > 1 AndAlso splits.All(Function(m) m.Name <> "" AndAlso m.QC > 0 AndAlso m.EER > 0))
+        Assert.IsTrue(diffusers.Any AndAlso diffusers.All(Function(m) m.Name <> "" AndAlso m.Connections.Count > 0 AndAlso m.TechnicalData.Count > 0))
+        Assert.IsTrue(pumps.Any AndAlso pumps.All(Function(m) m.Name <> "" AndAlso m.MainPump_kW > 0))
+    End Sub
+
+    ''' <summary>
     ''' A click of the pump tool on a rigid pipe splits it at a new circulator, with the shipped
     ''' union, ball valve and coupling on each side of the pump.
     ''' </summary>
