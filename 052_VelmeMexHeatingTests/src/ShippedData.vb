@@ -66,6 +66,34 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' After a pump splits a pipe, the split-pipe tool splits a pipe in two, both halves on its
+    ''' route (and flow).
+    ''' </summary>
+    <TestMethod()> Public Sub SplitPipe_AfterAPump_SplitsAPipeInTwo()
+        Dim building = Architectural.Tests.Abbreviations.bld
+        Dim manifold = AddManifold(0, 0)
+        Dim radiator = AddRadiator(2, 2)
+        ClickDoublePipeTool()
+        Dim start = manifold.GetFirstUnconnectedSecondaryPortsPairedPoint
+        VelmeMex.Heating.Tests.Abbreviations.Click(start)
+        VelmeMex.Heating.Tests.Abbreviations.Click(start.Polar(Math.PI, 3))
+        VelmeMex.Heating.Tests.Abbreviations.Click(start.Polar(Math.PI, 3).Polar(Math.PI / 2, 3))
+        VelmeMex.Heating.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+        Dim pipe = building.GetPipes.OrderByDescending(Function(p) p.Polyline.Length).First
+        ClickTool("Pump")
+        VelmeMex.Heating.Tests.Abbreviations.Click(pipe.Polyline.GetLongestSegment().MidPoint)
+        Dim pipeCount = building.GetPipes.Count
+
+        ClickTool("Arrow")
+        VelmeMex.Heating.Tests.Abbreviations.Click(pipe.Polyline.GetLongestSegment().MidPoint)
+        VelmeMex.Tests.TestBed.Current.mainForm.ClickRibbonButton("SplitPipeBtn")
+        VelmeMex.Heating.Tests.Abbreviations.Click(pipe.Polyline.GetLongestSegment().MidPoint)
+
+        Assert.AreEqual(pipeCount + 1, building.GetPipes.Count)
+        Assert.AreSame(pipe.PipeRoute, building.GetPipes.Last.PipeRoute)
+    End Sub
+
+    ''' <summary>
     ''' A click of the pump tool on a rigid pipe splits it at a new circulator, with the shipped
     ''' union, ball valve and coupling on each side of the pump.
     ''' </summary>

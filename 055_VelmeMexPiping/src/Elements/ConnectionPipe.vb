@@ -461,6 +461,9 @@ Namespace Elements
             End Get
             Set(value As PipeRoute)
                 _PipeRoute.Obj = value
+                ' The tag outline follows the route's tag text, so a pipe that gets its route after
+                ' it was made (a split, a pump) gets its tag outline here.
+                UpdateTagBoxAndPolyline()
             End Set
         End Property
 
