@@ -553,6 +553,43 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreEqual(2, fitS.Count)
     End Sub
 
+    <TestMethod()> Public Sub HeatPumpPipedToManifoldPrimaryPorts()
+        TestInitialize()
+
+        Dim hp = Abbreviations.AddHeatPumpMono(New Point(-3, 0))
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Dim hpt = hp.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).First
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(hpt)
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedPrimaryPortsPairedPoint)
+        Dim radiator = Abbreviations.AddRadiator(3, 4)
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+        Architectural.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+
+        ' The heat pump's route runs to the manifold and carries the manifold's flow.
+        Dim hpRoute = Architectural.Tests.Abbreviations.bld.GetPipes.First(Function(p) p.FromElement Is hp).PipeRoute
+        Assert.AreSame(manifold, hpRoute.ToElement)
+        Assert.IsTrue(radiator.PipeRoute.G > 0)
+        Assert.AreEqual(radiator.PipeRoute.G, hpRoute.G, 0.00001)
+    End Sub
+
+    <TestMethod()> Public Sub BoilerRoomManifold_TakesAHeatPumpsPipes()
+        TestInitialize()
+
+        Dim hp = Abbreviations.AddHeatPumpMono(New Point(-3, 0))
+        Architectural.Tests.Abbreviations.ClickTool("MainManifold")
+        Architectural.Tests.Abbreviations.Click(New Point(0, 0))
+        Dim manifold = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Manifold).Last
+        Dim primary = manifold.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).
+            First(Function(p) p.ElementType = VelmeMex.Piping.Products.ConnectionPort.ConnectionTypes.MainManifold_PrimaryPorts)
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(hp.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).First)
+        Architectural.Tests.Abbreviations.Click(primary)
+
+        Assert.IsTrue(Architectural.Tests.Abbreviations.bld.GetPipes.Any(Function(p) p.ToElement Is manifold OrElse p.FromElement Is manifold))
+    End Sub
+
     <TestMethod()> Public Sub UmbrellaRadiatorNetworkWith4Radiators()
         TestInitialize()
 

@@ -42,6 +42,52 @@ Public Class Sketches
     End Sub
 
     <TestMethod()>
+    Public Sub FCU_SelectedShowsItsProperties()
+        Abbreviations.TestInitialize()
+        Dim frm As frmProjectMain = TestBed.Current.mainForm
+        frm.ClickRibbonTab("TabModel")
+        frm.ClickRibbonButton("FCUTool")
+        Dim pnlBM = TryCast(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
+        pnlBM.Editor2dClick(0, 0)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Last
+        frm.ClickRibbonButton("ArrowTool")
+        pnlBM.Editor2dClick(fcu.BoundingBox.Center)
+        ' Selecting it fills the property grid without an exception, and drawing goes on.
+        frm.ClickRibbonButton("FCUTool")
+        pnlBM.Editor2dClick(3, 0)
+        Assert.AreEqual(2, Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Count)
+    End Sub
+
+    <TestMethod()>
+    Public Sub HydronicNetworkTab_DrawsTheHeatingTree()
+        Dim frm As frmProjectMain = TestBed.Current.mainForm
+        frm.ClickRibbonTab("TabModel")
+        Abbreviations.TestInitialize()
+        Abbreviations.AddManifold(0, 0)
+        ' The tab shown on a form of its own, so that it loads and draws.
+        Dim pnl As New VelmeMex.Piping.UI.pnlHydronicNetwork(CType(TestBed.Current.project, HeatingProject))
+        Using f As New System.Windows.Forms.Form
+            f.Controls.Add(pnl)
+            f.Show()
+            pnl.Action("refresh")
+            Dim vd = CType(pnl.Controls.Find("vdHydronic", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
+            Assert.IsTrue(vd.ActiveDocument.Model.Entities.Count > 0)
+        End Using
+    End Sub
+
+    <TestMethod()>
+    Public Sub ObjectsLegendSettings_ResketchTheLegends()
+        Abbreviations.TestInitialize()
+        Dim radiator = Abbreviations.AddRadiator(0, 0)
+        Dim tools As New Heating.Tools.HeatingExtraTools(CType(TestBed.Current.project, HeatingProject))
+        Dim resketched As New List(Of Architectural.Elements.Element)
+        AddHandler tools.ResketchElements, Sub(elements) resketched.AddRange(elements)
+        tools.ResketchObjectsAfterProjectLegendSettings()
+        tools.ResketchElementsAfterCalculation()
+        Assert.AreEqual(2, resketched.Where(Function(e) e Is radiator).Count)
+    End Sub
+
+    <TestMethod()>
     Public Sub TagTextAngle()
     End Sub
 
