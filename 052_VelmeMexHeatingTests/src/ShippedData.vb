@@ -100,6 +100,22 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' Climate data: the template's location, read back from the file, has the country and region
+    ''' of the weather library's location with its guid.
+    ''' </summary>
+    <TestMethod()> Public Sub NewProject_LocationHasItsCountryAndRegion()
+        Assert.AreEqual("Greece", prjh.Location.Country?.NameEnglish)
+        Assert.AreEqual("Europe", prjh.Location.RegionNameEnglish)
+    End Sub
+
+    ''' <summary>
+    ''' Climate data: the zone the template's location names is the zone the project finds for it.
+    ''' </summary>
+    <TestMethod()> Public Sub NewProject_LocationNamesItsClimateZone()
+        Assert.AreEqual(prjh.ClimateZone.ID, prjh.Location.ClimateZoneID)
+    End Sub
+
+    ''' <summary>
     ''' Climate data: the mean monthly values of the project's location list the twelve months.
     ''' </summary>
     <TestMethod()> Public Sub ClimateData_MonthlyValuesListTheMonths()

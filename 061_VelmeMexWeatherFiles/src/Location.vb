@@ -24,6 +24,10 @@ Partial Public Class Location
 	Private _guid As Guid = Guid.NewGuid
 
        Private _Country As New DataTypes.ObjectReference
+       ''' <summary>
+       ''' The program's weather library, opened once, where a location finds its country.
+       ''' </summary>
+       Private Shared _ProgramWeatherFiles As WeatherFiles.Libraries.WeatherFiles
        Private _TEECityID As New TInteger(-1)
        Private _ClimateZoneID As New TInteger(-1, , , , , , "CLIMATE_ZONE_INDEX")
 
@@ -174,6 +178,13 @@ Partial Public Class Location
 
        Public Property Country As Country
            Get
+               ' A location read from a project or another library holds its country as a guid
+               ' only, which links to nothing there: it takes the country of the location with its
+               ' guid in the program's weather library (as EnsureMonthlyWeatherValuesExist finds it).
+               If _Country.Obj Is Nothing Then
+                   If _ProgramWeatherFiles Is Nothing Then _ProgramWeatherFiles = New WeatherFiles.Libraries.WeatherFiles(VelmeMex.Libraries.LibraryType.BuiltIn, New Units())
+                   _Country.Obj = _ProgramWeatherFiles.Countries.FirstOrDefault(Function(c) c.Locations.Any(Function(l) l.guid = Me.guid))
+               End If
                ' DirectCast returns Nothing for an empty reference and throws if the stored
                ' object is not a Country.
                Return DirectCast(_Country.Obj, Country)
