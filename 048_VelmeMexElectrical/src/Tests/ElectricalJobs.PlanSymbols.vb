@@ -90,6 +90,39 @@ Namespace Tests
             Assert.IsInstanceOfType(grid.SelectedObject, GetType(UI.pnlSettingsView.PropertySubset))
         End Sub
 
+        <TestMethod()> Public Sub NetMeteringPackagesStandUnderTheirManufacturersPhases()
+            ' The packages library lists a package under its manufacturer's category of its phases.
+            Assert.IsTrue(NetMeteringPackages.SharedLib.cga.All(Function(p) p.Manufacturer.Categories.Any(Function(c) c.ID = p.Phases)))
+        End Sub
+
+        <TestMethod(), Timeout(60000)> Public Sub SolarPagePicksThePackageAndUndoLeavesNone()
+            Dim project As New ElectricalProject("Job package", ElectricalStandard.HD384, "")
+            Dim host As New Form
+            Dim page As New UI.pnlElectricalSolar(project)
+            host.Controls.Add(page)
+            host.Show()
+            Dim cmd As Undo.Command = Nothing
+            AddHandler page.DataChanged, Sub(c, sender) cmd = c
+            Dim package = NetMeteringPackages.SharedLib.cga.Last
+            ' Answers the dialog: the package's node in its tree, then OK.
+            Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of UI.frmSelectNetMeteringPackage).FirstOrDefault
+                                       If frm Is Nothing OrElse Not frm.Visible Then Return
+                                       timer.Stop()
+                                       Dim tree = frm.Panel1.Controls.OfType(Of Libraries.UI.pnlLibNetMeteringPackages).Single.MyTree
+                                       tree.SelectedNode = tree.Nodes.Find(package.guid.ToString, True).FirstOrDefault
+                                       frm.ButtonOK.PerformClick()
+                                   End Sub
+            timer.Start()
+            CType(page.Controls("buttonSelectPackage"), System.Windows.Forms.Button).PerformClick()
+            host.Close()
+            cmd.Execute()
+            Assert.AreSame(package, project.ElectricalSettings.PVNetMeteringPackage)
+            cmd.Unexecute()
+            Assert.IsNull(project.ElectricalSettings.PVNetMeteringPackage)
+        End Sub
+
         ''' <summary>A string of ten modules in a project located in Athens, picked from weather_files.lib.</summary>
         Private Shared Function StringInAthens(project As ElectricalProject) As PVStringFloorPlan
             Dim library As New WeatherFiles.Libraries.WeatherFiles(VelmeMex.Libraries.LibraryType.VelmeMex, project.Units)

@@ -73,9 +73,13 @@ Namespace UI
             Grid.Refresh()
         End Sub
 
-        ''' <summary>Sets a property of the target as an edit in the grid does: an undoable change.</summary>
-        Protected Sub ChangeValue(name As String, value As Object)
-            Dim change As New UndoableChange(_Target, name, value, CallByName(_Target, name, CallType.Get), Nothing, name)
+        ''' <summary>
+        ''' Sets a property of the target (or of another object, target) as an edit in the grid does:
+        ''' an undoable change.
+        ''' </summary>
+        Protected Sub ChangeValue(name As String, value As Object, Optional target As Object = Nothing)
+            target = If(target, _Target)
+            Dim change As New UndoableChange(target, name, value, CallByName(target, name, CallType.Get), Nothing, name)
             RaiseEvent DataChanged(New Command(change, name), Me)
             Grid.Refresh()
         End Sub
@@ -243,6 +247,23 @@ Namespace UI
                       "PVModulesClearance", "PVArrayCorridorWidth", "PVArrayHeightMultiplierToAvoidShading", "DistanceToAvoidShading",
                       "PVNetMeteringPackageManufacturerName", "PVNetMeteringPackageRatedPower", "PVNetMeteringPackagePhases",
                       "PVNetMeteringPackageNoOfPVModules", "PVNetMeteringPackageNoOfPVInverters", "PVNetMeteringPackageCatalogueNo")
+            Dim buttonSelect As New Button With {.Name = "buttonSelectPackage", .Text = SimpleLocalization.L("Select package...", "Επιλογή πακέτου..."), .Dock = DockStyle.Top, .Height = 28}
+            AddHandler buttonSelect.Click, Sub() SelectPackage()
+            Controls.Add(buttonSelect)
+        End Sub
+
+        ''' <summary>
+        ''' The package picked from the net-metering packages library becomes the project's package.
+        ''' The settings keep only the package's guid, so the undoable change is made on that stored
+        ''' guid (read by its field name, as the project reads its default models' guids): undo
+        ''' gives a project that had no package no package again.
+        ''' </summary>
+        Private Sub SelectPackage()
+            Using frm As New frmSelectNetMeteringPackage(_Project.Units)
+                If frm.ShowDialog() <> DialogResult.OK OrElse frm.SelectedPackage Is Nothing Then Return
+                Dim storedGuid = Reflection.PropertiesUtil.GetFieldValue("_PVNetMeteringPackageGUID", _Project.ElectricalSettings)
+                ChangeValue("Value", frm.SelectedPackage.guid.ToString, storedGuid)
+            End Using
         End Sub
 
         Public Overrides ReadOnly Property HelpTopic As String
