@@ -249,11 +249,12 @@ Public MustInherit Class Element
     End Property
 
     ''' <summary>
-    ''' Among elements under the mouse, the higher priority is picked first.
+    ''' Among elements under the mouse, the higher priority is picked first; an element that sets
+    ''' none has the typical one (Other), above rooms, walls and openings.
     ''' </summary>
     Public Overridable ReadOnly Property SelectionPriority As Integer
         Get
-            Return 0
+            Return Elements.SelectionPriority.Other
         End Get
     End Property
 
