@@ -76,6 +76,41 @@ Public Class Sketches
     End Sub
 
     <TestMethod()>
+    Public Sub FCU_InARoom_IsSelectedByAClick()
+        Abbreviations.TestInitialize()
+        Dim room = Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))
+        Architectural.Tests.Abbreviations.ClickTool("FCU")
+        Architectural.Tests.Abbreviations.Click(0, 0)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Last
+        Architectural.Tests.Abbreviations.ClickArrowTool()
+        Architectural.Tests.Abbreviations.Click(fcu.ElementBoundingBox.Center)
+        ' The unit, not the room around it, takes the click.
+        Assert.AreSame(fcu, Architectural.Tests.Abbreviations.bld.ActiveFloor.Selection.Single)
+    End Sub
+
+    <TestMethod()>
+    Public Sub HydronicNetworkTab_DrawsTheRadiatorsPipedToAManifold()
+        Abbreviations.TestInitialize()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        For Each x In {2, 4}
+            Dim radiator = Abbreviations.AddRadiator(x, 4)
+            Abbreviations.ClickDoublePipeTool()
+            Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+            Architectural.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+        Next
+        Dim pnl As New VelmeMex.Piping.UI.pnlHydronicNetwork(CType(TestBed.Current.project, HeatingProject))
+        Using f As New System.Windows.Forms.Form
+            f.Controls.Add(pnl)
+            f.Show()
+            pnl.Action("refresh")
+            Dim vd = CType(pnl.Controls.Find("vdHydronic", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
+            ' Each radiator hangs from its own manifold port, so both are drawn under the manifold.
+            Dim texts = vd.ActiveDocument.Model.Entities.OfType(Of VectorDraw.Professional.vdFigures.vdText).Select(Function(t) t.TextString).ToList
+            CollectionAssert.IsSubsetOf({"RAD1", "RAD2"}, texts)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub ObjectsLegendSettings_ResketchTheLegends()
         Abbreviations.TestInitialize()
         Dim radiator = Abbreviations.AddRadiator(0, 0)

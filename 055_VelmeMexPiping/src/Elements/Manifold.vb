@@ -1472,7 +1472,9 @@ Namespace Elements
                 Dim pl2 As New PipeLink(Me, outlets2(i), as2Lists(inlets2.Count + i), , pl1)
                 Me._PipeLinks.AddRange({pl1, pl2})
             Next
-            Me._PipeLinks.UpdateGeometry()
+            ' Each link also finds the pipe joined at its port, so a port shows as connected and a route
+            ' knows the port it starts from.
+            Me._PipeLinks.UpdateGeometry(False, True)
         End Sub
 
         '  Gets if this Element is Curved 3D
