@@ -859,4 +859,17 @@ Imports VectorDraw.Professional.vdObjects
         ' The committed flexible pipe is drawn in DarkRed.
         VelmeMex.Tests.Util.AssertColorsAreEqual(System.Drawing.Color.DarkRed, newPolylines.PenColor.SystemColor)
     End Sub
+
+    <TestMethod()>
+    Public Sub FlexibleAirDuct_StartsOnADiffuserSpigot()
+        TestInitialize()
+        Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))
+        Abbreviations.ClickAirDiffuserCeilingSupplyTool()
+        Architectural.Tests.Abbreviations.Click(0, 0)
+        Dim diffuser = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of AirDiffuser).Last
+        Architectural.Tests.Abbreviations.ClickTool("FlexibleAirDuct")
+        Architectural.Tests.Abbreviations.Click(diffuser.PipeLinks.First.FinalPort.Point)
+        ' The click on the spigot is the duct's first point.
+        Assert.AreEqual(1, CType(Abbreviations.pnl.ActiveTool, VelmeMex.Piping.Tools.PipeTool).Points.Count)
+    End Sub
 End Class

@@ -484,7 +484,7 @@ Namespace Products
                     ' Port names are 1-based and prefixed by the operation, e.g. "InSpigots.1" for
                     ' supply air and "OutSpigots.2" otherwise.
                     Dim connectionName As String = If(diffuser.Operation = DiffuserOperation.SupplyAir, "In", "Out") + "Spigots." + i.ToString
-                    joints.Add(New ConnectionPort(oLine, p, direction, ConnectionPort.ConnectionTypes.single_port, fluidType, SpigotColor, connectionName))
+                    joints.Add(New ConnectionPort(oLine, p, direction, ConnectionPort.ConnectionTypes.AirDiffuserPlenumBox, fluidType, SpigotColor, connectionName))
                 Next
 
                 Return joints
@@ -521,7 +521,7 @@ Namespace Products
                     Dim additionalSides As List(Of ModelConnection.Sides) = {Sides.Upper, Sides.Left, Sides.Right, Sides.Bottom}.ToList
                     If additionalSides.Contains(connection.Side) Then oLine.AddZ((Me.STOMIO_H + Me.DUMPER_H) / 1000)
                     Dim connectionName As String = If(direction = Directions.Incoming, "In", "Out") + "Spigots." + indexOfConnection.ToString
-                    port.Add(New ConnectionPort(oLine, connection, direction, ConnectionPort.ConnectionTypes.single_port, fluidType, SpigotColor, connectionName))
+                    port.Add(New ConnectionPort(oLine, connection, direction, ConnectionPort.ConnectionTypes.AirDiffuserPlenumBox, fluidType, SpigotColor, connectionName))
                 Next
 
                 Return port

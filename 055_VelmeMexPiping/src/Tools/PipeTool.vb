@@ -352,7 +352,12 @@ Namespace Tools
             If msg.Trim <> "" Then Tooltip.Show(msg, mtype, 10)
         End Sub
         Protected Overridable Sub InitializeAnchorPoints()
-
+            ' Anchors are the unconnected single ports (spigots, emitter and manifold ports) of the
+            ' active floor's pipe-connectable elements, which the handlers' snap tests offer.
+            _AnchorPoints.Clear()
+            _AnchorPoints.AddRange((From item As Element In Building.Elements
+                                    Where item.Floor Is Building.ActiveFloor).OfType(Of IPipeConnectableElement).
+                                   SelectMany(Function(e) e.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single)))
         End Sub
         Friend Sub ResetDrawingProperties()
             _Points.Clear()
