@@ -872,4 +872,17 @@ Imports VectorDraw.Professional.vdObjects
         ' The click on the spigot is the duct's first point.
         Assert.AreEqual(1, CType(Abbreviations.pnl.ActiveTool, VelmeMex.Piping.Tools.PipeTool).Points.Count)
     End Sub
+
+    <TestMethod()>
+    Public Sub FlexibleAirDuct_FromADiffuserSpigot_IsDrawnToTheCursor()
+        TestInitialize()
+        Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))
+        Abbreviations.ClickAirDiffuserCeilingSupplyTool()
+        Architectural.Tests.Abbreviations.Click(0, 0)
+        Dim diffuser = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of AirDiffuser).Last
+        Architectural.Tests.Abbreviations.ClickTool("FlexibleAirDuct")
+        Architectural.Tests.Abbreviations.Click(diffuser.PipeLinks.First.FinalPort.Point)
+        ' The duct's preview takes the colour of the spigot's air.
+        Assert.IsTrue(Architectural.Tests.Abbreviations.TestActionDraw(New Point(1, 1, 0, -1, -1)).Figures.Any)
+    End Sub
 End Class

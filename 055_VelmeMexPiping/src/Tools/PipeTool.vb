@@ -352,9 +352,10 @@ Namespace Tools
             If msg.Trim <> "" Then Tooltip.Show(msg, mtype, 10)
         End Sub
         Protected Overridable Sub InitializeAnchorPoints()
-            ' Anchors are the unconnected single ports (spigots, emitter and manifold ports) of the
-            ' active floor's pipe-connectable elements, which the handlers' snap tests offer.
+            ' A flexible air duct's anchors are the unconnected single ports (the plenum spigots) of
+            ' the active floor's pipe-connectable elements, which its handler's snap test offers.
             _AnchorPoints.Clear()
+            If _PipeType <> PipeTypes.FlexibleAirDuct Then Return
             _AnchorPoints.AddRange((From item As Element In Building.Elements
                                     Where item.Floor Is Building.ActiveFloor).OfType(Of IPipeConnectableElement).
                                    SelectMany(Function(e) e.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single)))
