@@ -66,6 +66,23 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' The template's apartment manifolds hold their balancing valves' Kv curve, so the circuits
+    ''' piped to one are balanced in valve turns (-1 says the curve is empty).
+    ''' </summary>
+    <TestMethod()> Public Sub ApartmentManifold_BalancesItsCircuitsInValveTurns()
+        Dim manifold = AddManifold(0, 0)
+        For Each x In {2, 6}
+            Dim radiator = AddRadiator(x, 4)
+            ClickDoublePipeTool()
+            VelmeMex.Heating.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+            VelmeMex.Heating.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+        Next
+        Dim turns = manifold.OutgoingPipeRoutes.Select(Function(pr) pr.Valve_Turns_Balanced).ToList
+        Assert.AreEqual(2, turns.Count)
+        Assert.IsTrue(turns.All(Function(n) n > 0), String.Join(", ", turns))
+    End Sub
+
+    ''' <summary>
     ''' After a pump splits a pipe, the split-pipe tool splits a pipe in two, both halves on its
     ''' route (and flow).
     ''' </summary>
