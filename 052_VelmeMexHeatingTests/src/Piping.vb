@@ -885,4 +885,26 @@ Imports VectorDraw.Professional.vdObjects
         ' The duct's preview takes the colour of the spigot's air.
         Assert.IsTrue(Architectural.Tests.Abbreviations.TestActionDraw(New Point(1, 1, 0, -1, -1)).Figures.Any)
     End Sub
+
+    <TestMethod()>
+    Public Sub FlexibleAirDuct_FromADiffuserSpigotToADuctedFCUSpigot_IsBuiltWithItsDuctModel()
+        TestInitialize()
+        Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))
+        Abbreviations.ClickAirDiffuserCeilingReturnTool()
+        Architectural.Tests.Abbreviations.Click(0, 0)
+        Dim diffuser = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of AirDiffuser).Last
+        Abbreviations.ClickDuctedFanCoilTool()
+        Architectural.Tests.Abbreviations.Click(1, 2)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of FanCoilUnit).Last
+        Architectural.Tests.Abbreviations.ClickTool("FlexibleAirDuct")
+        Architectural.Tests.Abbreviations.Click(diffuser.PipeLinks.First.FinalPort.Point)
+        Architectural.Tests.Abbreviations.Click(0, 1)
+        Architectural.Tests.Abbreviations.Click(fcu.ConnectionInletSpigots.First.Point)
+        ' The return air duct runs from the diffuser to the unit's inlet spigot, with the duct model
+        ' of the spigot's size.
+        Dim route = CType(TestBed.Current.project, HeatingProject).PipeRoutes.Single
+        Assert.AreEqual("ALFLEX01", route.Name)
+        Assert.AreSame(fcu, route.ToElement)
+        Assert.IsNotNull(route.Model)
+    End Sub
 End Class

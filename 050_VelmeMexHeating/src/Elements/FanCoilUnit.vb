@@ -298,6 +298,23 @@ Public Class FanCoilUnit
         End Get
     End Property
 
+    ''' <summary>
+    ''' Besides its water ports, a ducted unit offers its air spigots as single points, where
+    ''' flexible ducts join it; a spigot is connected when a duct names it as its end port.
+    ''' </summary>
+    Public Overrides Function GetConnectionPoints(status As ConnectionPoint.Status, pairing As ConnectionPoint.Pairing) As IEnumerable(Of ConnectionPoint)
+        Dim points = MyBase.GetConnectionPoints(status, pairing)
+        If pairing <> ConnectionPoint.Pairing.Single OrElse Not IsDuctedUnit Then Return points
+        Dim ducts = ConnectedPipes
+        Dim isJoined = Function(s As ConnectionPort) ducts.Any(Function(p) (p.FromElement Is Me AndAlso p.FromElementConnectionPortName = s.Name) OrElse
+                                                                (p.ToElement Is Me AndAlso p.ToElementConnectionPortName = s.Name))
+        Dim spigots = From s In ConnectionInletSpigots.Concat(ConnectionOutletSpigots)
+                      Let joined = isJoined(s)
+                      Where status = ConnectionPoint.Status.Indifferent OrElse joined = (status = ConnectionPoint.Status.Connected)
+                      Select New ConnectionPoint(s, Me, -Floor.Elevation) With {.IsConnected = joined}
+        Return points.Concat(spigots).ToList
+    End Function
+
     Public ReadOnly Property FanAirFlow As String
         Get
             Return If(Model?.GetFanAirFlow(FanSpeed, Project.Units.Unit_AirFlowRate), "-")

@@ -560,13 +560,13 @@ Namespace Elements
 #Region "Piping"
 
         ''' <summary>
-        ''' The route that feeds the emitter: the first route that ends at it. Each read scans the
-        ''' project's routes again.
+        ''' The route that feeds the emitter: the first water route that ends at it (a ducted fan
+        ''' coil unit's return air duct ends at it too). Each read scans the project's routes again.
         ''' </summary>
         Public ReadOnly Property PipeRoute As PipeRoute
             Get
                 If Project Is Nothing Then Return Nothing
-                Return (From pr In Project.PipeRoutes Where pr.ToElement Is Me).FirstOrDefault
+                Return (From pr In Project.PipeRoutes Where pr.ToElement Is Me AndAlso pr.RouteType <> Piping.Elements.PipeRoute.RouteTypes.FlexibleAirDuct).FirstOrDefault
             End Get
         End Property
 

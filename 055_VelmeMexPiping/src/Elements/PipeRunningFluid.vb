@@ -21,8 +21,6 @@ Public Enum PipeRunningFluid
    OutSideAir = 23
    ExhaustAir = 24
    ' Fluids named by the product models of other domains (boilers, tanks, heat pumps, units).
-   AirReturn = 100
-   AirSupply = 101
    All = 102
    Both = 103
    DCW = 106
@@ -47,8 +45,6 @@ Public Enum PipeRunningFluid
    Steam = 132
    Supply_Air = 134
    Unknown = 135
-   VENTILATION_Collecting_Air = 136
-   VENTILATION_Supply_Air = 137
    Water = 139
    ' An underfloor circuit names the water it gives back HotOutputReturn and the water it takes
    ' in HotInputSupply: the heating return and supply.
@@ -69,5 +65,12 @@ Public Enum PipeRunningFluid
    ' The riser diagram names the heating network's water PressuredHotWater; the hydronic tree
    ' and the ports name it Heating.
    PressuredHotWater = Heating
+   ' A fan coil unit names the air its plenum spigots take in AirReturn and give out AirSupply;
+   ' a diffuser names its spigot's air after the port: a supply diffuser's spigot collects the
+   ' supply air the duct brings, a return diffuser's spigot supplies the duct with return air.
+   AirReturn = ReturnAir
+   AirSupply = SupplyAir
+   VENTILATION_Collecting_Air = SupplyAir
+   VENTILATION_Supply_Air = ReturnAir
 End Enum
 End Namespace

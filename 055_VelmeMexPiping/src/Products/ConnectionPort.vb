@@ -43,13 +43,14 @@ Namespace Products
             XPositive
             XNegative
             Spigot
-            InSpigot
-            SecondaryPortsSupply
+            SecondaryPortsSupply = 22
             Inlet
             Outlet
             ' The manifold outlets a double pipe starts from.
             DoublePipe = FlatManifold_SecondaryPorts
             Terminal = HeatEmitter
+            ' A fan coil unit's plenum spigots, which flexible ducts join to a diffuser's.
+            InSpigot = FanCoilUnitPlenumBox
             Primary = 27
             Secondary
             FloorHeating

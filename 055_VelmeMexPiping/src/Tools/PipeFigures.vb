@@ -82,9 +82,7 @@ Public Class PipeFigures
         {Elements.PipeRunningFluid.WasteWater, Drawing.Color.Brown},
         {Elements.PipeRunningFluid.RainWater, Drawing.Color.Silver},
         {Elements.PipeRunningFluid.SupplyAir, Drawing.Color.Green},
-        {Elements.PipeRunningFluid.ReturnAir, Drawing.Color.DarkGreen},
-        {Elements.PipeRunningFluid.VENTILATION_Supply_Air, Drawing.Color.Green},
-        {Elements.PipeRunningFluid.VENTILATION_Collecting_Air, Drawing.Color.DarkGreen}
+        {Elements.PipeRunningFluid.ReturnAir, Drawing.Color.DarkGreen}
     }
 
     Public Shared Function GetPipeColor(ByVal fluidType As Elements.PipeRunningFluid) As System.Drawing.Color

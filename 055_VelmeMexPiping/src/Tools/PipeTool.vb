@@ -507,7 +507,9 @@ Namespace Tools
 
             Dim c As New Combobox("PipingSystem", Combobox.ComboboxStyle.Dropdown, 170)
             c.ButtonGroup = "PipeModelGrp"
-            Dim ps As PipingSystem = If(PipingSystem, _PipeSettings?.DefaultRigidPipingSystem)
+            ' A flexible air duct starts with the project's default duct system, other pipes with the
+            ' default rigid system.
+            Dim ps As PipingSystem = If(PipingSystem, If(_PipeType = PipeTypes.FlexibleAirDuct, _PipeSettings?.DefaultFlexibleAluminiumDuctPipingSystem, _PipeSettings?.DefaultRigidPipingSystem))
             For Each v As PipingSystem In GetAvailablePipingSystems()
                 ' GetAvailablePipingSystems already leaves drainage systems out, and risers get
                 ' only rigid systems.
