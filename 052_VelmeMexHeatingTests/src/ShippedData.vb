@@ -83,6 +83,17 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' Each fan coil model's rated water flow carries its rated heat output at the 5 K drop of the
+    ''' 50/45 rating (Q = G·ρ·c·ΔT), read in the project's circuit flow unit (l/h).
+    ''' </summary>
+    <TestMethod()> Public Sub FCUModels_RatedWaterFlowCarriesTheirOutput()
+        For Each m In prjh.FCUs.SelectMany(Function(t) t.Models.Cast(Of VelmeMex.Heating.Products.FCUModel))
+            Dim litresPerHour = m.GetGwn_H_50_45_ConvertToCircuitFlowRate(VelmeMex.Heating.Products.FCUFanSpeed.None, prjh.Units)
+            Assert.AreEqual(m.QHmax_50_45 * 3600 / (4186 * 5), litresPerHour, litresPerHour * 0.1, m.Name)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' After a pump splits a pipe, the split-pipe tool splits a pipe in two, both halves on its
     ''' route (and flow).
     ''' </summary>
