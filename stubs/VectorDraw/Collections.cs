@@ -38,6 +38,20 @@ namespace VectorDraw.Professional.vdCollections
         public vdEntities() { }
         public vdEntities(IEnumerable<vdFigure> items) : base(items) { }
 
+        /// <summary>The document whose layout holds these figures (none for a block's or a selection's).</summary>
+        internal vdDocument Owner;
+
+        /// <summary>A figure added to a layout without a layer joins its document, on the document's active layer.</summary>
+        public override bool AddItem(vdFigure item)
+        {
+            if (item != null && Owner != null && item.Layer == null)
+            {
+                if (item.Document == null) item.SetUnRegisterDocument(Owner);
+                item.Layer = Owner.ActiveLayer;
+            }
+            return base.AddItem(item);
+        }
+
         public void AddItems(params vdFigure[] items) { foreach (var i in items) AddItem(i); }
         public void AddItems(vdEntities items) { foreach (var i in items) AddItem(i); }
 

@@ -20,7 +20,7 @@ namespace VectorDraw.Professional.vdObjects
     public partial class vdLayout : vdPrimary
     {
         public vdLayout() { }
-        public vdLayout(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; ActiveAction = new VectorDraw.Professional.Actions.ActionManager(this); }
+        public vdLayout(vdDocument doc, string name) { SetUnRegisterDocument(doc); Name = name; Entities.Owner = doc; ActiveAction = new VectorDraw.Professional.Actions.ActionManager(this); }
         public string Name { get; set; } = "Model";
         public vdEntities Entities { get; set; } = new vdEntities();
         public Box BoundingBox { get { return Entities.GetBoundingBox(); } }

@@ -42,5 +42,23 @@ Public Class PrintSettingsTests
         Assert.AreEqual(5, insert.InsertionPoint.y, 0.000001)
     End Sub
 
+    ''' <summary>
+    ''' A floor's underlay leaves its image definition among the plan's figures, with no layer of
+    ''' its own, also after the underlay is removed: the preview still copies the plan.
+    ''' </summary>
+    <TestMethod>
+    Public Sub PrintPreview_CopiesThePlanBesideAnUnderlaysImageDefinition()
+        Dim doc = (New VectorDraw.Professional.Components.vdDocumentComponent).Document
+        doc.Model.Entities.AddItem(New vdImageDef(doc, "FloorPlanImageDrawing"))
+        doc.Model.Entities.AddItem(New vdLine(doc, New gPoint(0, 0, 0), New gPoint(20, 10, 0)))
+
+        Using host As New Form, panel As New pnlEditPrintSettings(doc, New Settings With {.Scale = 0.01, .PaperWidth = 297, .PaperHeight = 210}, DUnit.Meter, formOption:=False, applyWaterMarksIfNeeded:=False)
+            host.Controls.Add(panel)
+            host.Show()
+            Application.DoEvents()
+            Assert.IsTrue(panel.FullDocument.Model.Entities.OfType(Of vdLine).Any(Function(l) l.Layer.Name = "Document"))
+        End Using
+    End Sub
+
 End Class
 End Namespace
