@@ -333,17 +333,19 @@ namespace VectorDraw.Professional.vdObjects
         /// <summary>
         /// Prints the print window (the layout's extents when none) on the printer, fitted to the
         /// page's margins, on the chosen paper. A PrinterName that is a .pdf file name writes that
-        /// PDF instead. False when no printer could print it.
+        /// PDF instead, the print window filling the page (see vdLayout.ExportPdf). False when no
+        /// printer could print it.
         /// </summary>
         public bool PrintOut()
         {
             var layout = Layout;
             if (layout == null) return false;
-            var box = PrintWindow != null && !PrintWindow.IsEmpty ? PrintWindow : layout.GetExtents();
+            bool window = PrintWindow != null && !PrintWindow.IsEmpty;
+            var box = window ? PrintWindow : layout.GetExtents();
             if (string.Equals(System.IO.Path.GetExtension(PrinterName ?? ""), ".pdf", StringComparison.OrdinalIgnoreCase))
             {
                 var flags = layout.Document?.FileProperties.PDFExportProperties ?? vdFileProperties.PDFExportPropertiesFlags.None;
-                return layout.ExportPdf(PrinterName, box, PaperName, LandScape, (flags & vdFileProperties.PDFExportPropertiesFlags.SetColorToBlack) != 0);
+                return layout.ExportPdf(PrinterName, box, PaperName, LandScape, (flags & vdFileProperties.PDFExportPropertiesFlags.SetColorToBlack) != 0, window);
             }
             try
             {

@@ -110,17 +110,19 @@ namespace VectorDraw.Professional.vdObjects
         /// <summary>
         /// Writes the figures inside the world box as a one-page PDF: on the paper named (A4 when
         /// none is known), turned landscape when asked, or, with no paper named, when the box is
-        /// wider than high; the box fits the page inside a 10 mm margin. Black draws every figure
-        /// in black. Returns false when the file cannot be written.
+        /// wider than high. A print window is the sheet: it fills the page (a PDF page has no
+        /// unprintable edge), so a window of the paper's size in millimetres prints at 1:1; the
+        /// drawing's extents (printWindow false) fit the page inside a 10 mm margin. Black draws
+        /// every figure in black. Returns false when the file cannot be written.
         /// </summary>
-        public bool ExportPdf(string fileName, Box worldBox, string paperName, bool landscape, bool black)
+        public bool ExportPdf(string fileName, Box worldBox, string paperName, bool landscape, bool black, bool printWindow)
         {
             SizeF paper;
             string key = Papers.Keys.FirstOrDefault(k => (paperName ?? "").StartsWith(k, StringComparison.OrdinalIgnoreCase));
             paper = key != null ? Papers[key] : Papers["A4"];
             if (string.IsNullOrEmpty(paperName) && worldBox != null && !worldBox.IsEmpty) landscape = worldBox.Width > worldBox.Height;
             double pw = landscape ? paper.Height : paper.Width, ph = landscape ? paper.Width : paper.Height;
-            const double margin = 28.35;
+            double margin = printWindow ? 0 : 28.35;
             try
             {
                 VectorDraw.Render.PdfFonts.EnsureResolver();
@@ -162,9 +164,9 @@ namespace VectorDraw.Professional.vdObjects
             var flags = FileProperties.PDFExportProperties;
             var printer = layout.Printer;
             bool fit = (flags & vdFileProperties.PDFExportPropertiesFlags.FitPageOnExport) != 0;
-            Box box = !fit && printer.PrintWindow != null && !printer.PrintWindow.IsEmpty ? printer.PrintWindow : layout.GetExtents();
-            return layout.ExportPdf(fileName, box, printer.PaperName, printer.LandScape,
-                                    (flags & vdFileProperties.PDFExportPropertiesFlags.SetColorToBlack) != 0);
+            bool window = !fit && printer.PrintWindow != null && !printer.PrintWindow.IsEmpty;
+            return layout.ExportPdf(fileName, window ? printer.PrintWindow : layout.GetExtents(), printer.PaperName, printer.LandScape,
+                                    (flags & vdFileProperties.PDFExportPropertiesFlags.SetColorToBlack) != 0, window);
         }
     }
 }

@@ -1,3 +1,6 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports Microsoft.VisualStudio.TestTools.UnitTesting
 Imports VectorDraw.Geometry
@@ -58,6 +61,42 @@ Public Class PrintSettingsTests
             Application.DoEvents()
             Assert.IsTrue(panel.FullDocument.Model.Entities.OfType(Of vdLine).Any(Function(l) l.Layer.Name = "Document"))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The plan's PDF, written as the floor plan's PDF export writes it, is at the chosen scale: at
+    ''' 1/50 on A3 a 10 m wall is 200 mm (566.93 pt) long on the page.
+    ''' </summary>
+    <TestMethod>
+    Public Sub PlanPdf_IsAtTheChosenScale()
+        Dim doc = (New VectorDraw.Professional.Components.vdDocumentComponent).Document
+        doc.Model.Entities.AddItem(New vdLine(doc, New gPoint(0, 0, 0), New gPoint(10, 0, 0)))
+        Dim settings As New Settings With {.Scale = 0.02, .PaperWidth = 420, .PaperHeight = 297}
+        Dim pdfFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".pdf")
+
+        Using host As New Form, panel As New pnlEditPrintSettings(doc, settings, DUnit.Meter, formOption:=False, applyWaterMarksIfNeeded:=False)
+            host.Controls.Add(panel)
+            host.Show()
+            Application.DoEvents()
+            Dim p = panel.FullDocument.ActiveLayOut.Printer
+            p.PrinterName = pdfFile
+            p.AdjustFrom(settings, False)
+            Assert.IsTrue(p.PrintOut())
+        End Using
+
+        ' The lines ("x y m", "x y l") of the PDF's deflated streams.
+        Dim bytes = File.ReadAllBytes(pdfFile)
+        Dim latin1 = Text.Encoding.GetEncoding(28591)
+        Dim lengths As New List(Of Double)
+        For Each s As Match In Regex.Matches(latin1.GetString(bytes), "/FlateDecode[^>]*>>\s*stream\r?\n")
+            Using r As New StreamReader(New DeflateStream(New MemoryStream(bytes, s.Index + s.Length + 2, bytes.Length - s.Index - s.Length - 2), CompressionMode.Decompress), latin1)
+                For Each m As Match In Regex.Matches(r.ReadToEnd(), "([\d.]+) ([\d.]+) m\n([\d.]+) ([\d.]+) l")
+                    lengths.Add(Math.Abs(Val(m.Groups(3).Value) - Val(m.Groups(1).Value)))
+                Next
+            End Using
+        Next
+        File.Delete(pdfFile)
+        Assert.IsTrue(lengths.Any(Function(l) Math.Abs(l - 566.93) < 0.1), String.Join(" ", lengths))
     End Sub
 
 End Class
