@@ -103,13 +103,28 @@ Namespace UI
             Public Sub New(target As Object, names As String())
                 _Target = target
                 Dim all = TypeDescriptor.GetProperties(target)
+                Dim strings = ObjectInfo(target)
                 Dim chosen As New List(Of PropertyDescriptor)
                 For Each n In names
                     Dim p = all.Find(n, True)
-                    If p IsNot Nothing Then chosen.Add(New TargetProperty(p, target))
+                    If p IsNot Nothing Then chosen.Add(New TargetProperty(p, target, strings))
                 Next
                 _Properties = New PropertyDescriptorCollection(chosen.ToArray, True)
             End Sub
+
+            ''' <summary>
+            ''' The target's strings (langres\ObjectInfo): its own resource file, or for an object
+            ''' without one the file named after its type without the root namespace
+            ''' ("Electrical.Settings").
+            ''' </summary>
+            Private Shared Function ObjectInfo(target As Object) As Dictionary(Of String, String)
+                Dim file As String = TryCast(target, DataTypes.IHasResources)?.ResourceFile
+                If String.IsNullOrEmpty(file) Then
+                    file = target.GetType.FullName
+                    If file.StartsWith("VelmeMex.") Then file = file.Substring("VelmeMex.".Length)
+                End If
+                Return Localization.ResourceFiles.LoadLocalizedObjectInfo(file, Application.Current.Language)
+            End Function
 
             Public Function GetAttributes() As AttributeCollection Implements ICustomTypeDescriptor.GetAttributes
                 Return AttributeCollection.Empty
@@ -154,17 +169,36 @@ Namespace UI
             End Function
         End Class
 
-        ''' <summary>A property of the target, browsable whatever attributes the target class gives it.</summary>
+        ''' <summary>
+        ''' A property of the target, browsable whatever attributes the target class gives it, shown
+        ''' under the name and description its strings give it ("X" or "Name_X", "Desc_X", as the
+        ''' drawing's property grids read them), else under its member name.
+        ''' </summary>
         Private Class TargetProperty
             Inherits PropertyDescriptor
             Private ReadOnly _Inner As PropertyDescriptor
             Private ReadOnly _Target As Object
+            Private ReadOnly _DisplayName As String
+            Private ReadOnly _Description As String
 
-            Public Sub New(inner As PropertyDescriptor, target As Object)
+            Public Sub New(inner As PropertyDescriptor, target As Object, strings As Dictionary(Of String, String))
                 MyBase.New(inner.Name, New Attribute() {})
                 _Inner = inner
                 _Target = target
+                Dim key = {inner.Name, "Name_" & inner.Name}.FirstOrDefault(Function(k) strings.ContainsKey(k))
+                _DisplayName = If(key Is Nothing, inner.Name, strings(key))
+                _Description = If(strings.ContainsKey("Desc_" & inner.Name), strings("Desc_" & inner.Name), "")
             End Sub
+            Public Overrides ReadOnly Property DisplayName As String
+                Get
+                    Return _DisplayName
+                End Get
+            End Property
+            Public Overrides ReadOnly Property Description As String
+                Get
+                    Return _Description
+                End Get
+            End Property
             Public Overrides ReadOnly Property ComponentType As Type
                 Get
                     Return _Target.GetType
