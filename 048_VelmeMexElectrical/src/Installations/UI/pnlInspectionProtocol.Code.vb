@@ -94,8 +94,19 @@ Namespace Installations.UI
             End If
         End Sub
 
-        ''' <summary>A circuit's Measurement cell is the button that reads its readings from a file.</summary>
+        ''' <summary>
+        ''' The columns the panel's strings name ("GridCircuits_" and the column's key) show under
+        ''' that name, the circuit's other members are hidden; a circuit's Measurement cell is the
+        ''' button that reads its readings from a file.
+        ''' </summary>
         Private Sub GridCircuits_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles GridCircuits.InitializeLayout
+            Dim strings As Dictionary(Of String, String) = Nothing
+            _Controls.Translations.TryGetValue(Application.Current.Language.ToLowerInvariant, strings)
+            For Each col As UltraGridColumn In e.Layout.Bands(0).Columns
+                Dim key = "GridCircuits_" & col.Key
+                col.Hidden = strings Is Nothing OrElse Not strings.ContainsKey(key)
+                If Not col.Hidden Then col.Header.Caption = strings(key)
+            Next
             If e.Layout.Bands(0).Columns.Exists("Measurement") Then e.Layout.Bands(0).Columns("Measurement").Style = ColumnStyle.Button
         End Sub
 
