@@ -38,4 +38,14 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         Assert.IsFalse(report.BreakToBufferTank)
     End Sub
 
+    ''' <summary>The Reports tab's cover holds the project's name, description and engineer.</summary>
+    <TestMethod()> Public Sub Cover_HoldsTheProjectsData()
+        prjh.Description = "Two flats"
+        prjh.Engineers.Add(New VelmeMex.Models.Engineer("Maria", "Papadopoulos"))
+        Dim tree = CType(New VelmeMex.Heating.UI.pnlProjectOutput(prjh).Controls.Find("ReportsTree", True).Single, TreeView)
+        Dim cover = CType(tree.Nodes.Find("Cover", True).Single.Tag, Func(Of VelmeMex.Documents.Section)).Invoke
+        Dim texts = cover.Content.Elements.OfType(Of VelmeMex.Documents.Table).SelectMany(Function(t) t.Cells).Select(Function(c) c.ToString).ToList
+        CollectionAssert.IsSubsetOf({prjh.Name, "Two flats", "Papadopoulos Maria"}, texts)
+    End Sub
+
 End Class

@@ -71,7 +71,7 @@ Partial Public Class pnlProjectOutput
         ReportsTree.CheckBoxes = True
         Dim root = FolderNode("Folder-Root", L("Project", "Μελέτη"))
         ReportsTree.Nodes.Add(root)
-        root.Nodes.Add(SectionNode("Cover", L("Cover", "Εξώφυλλο"), Function() New Cover(_Project.Name)))
+        root.Nodes.Add(SectionNode("Cover", L("Cover", "Εξώφυλλο"), Function() Cover.Default_(_Document, _Project.Name, _Project.Description, _Project.ReportSettings.Office, String.Join(", ", _Project.Engineers.Select(Function(e) e.FullName)), _Project.ReportSettings.DateToString, "", _Project.ReportSettings.LogoFileName)))
         root.Nodes.Add(SectionNode("TOC", L("Table of contents", "Πίνακας περιεχομένων"), Function() New TOC(L("Table of contents", "Πίνακας περιεχομένων"))))
         root.Nodes.Add(SectionNode("ProjectData", L("Project Data", "Δεδομένα Μελέτης"), Function() New HeatingReports.ProjectData(_Document, _Project)))
         root.Nodes.Add(GetHeatLossesNodes())
