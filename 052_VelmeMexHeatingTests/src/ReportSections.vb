@@ -48,4 +48,14 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         CollectionAssert.IsSubsetOf({prjh.Name, "Two flats", "Papadopoulos Maria"}, texts)
     End Sub
 
+    ''' <summary>The bill of quantities' print preview writes its PDF (no viewer here to show it).</summary>
+    <TestMethod()> Public Sub Quantities_PrintPreviewWritesThePdf()
+        Dim start = Date.Now.AddSeconds(-1)
+        Try
+            Call New VelmeMex.Heating.UI.pnlQuantities(prjh).Action("printpreview")
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
+        Assert.IsTrue(New DirectoryInfo(Path.GetTempPath).GetFiles("*.pdf").Any(Function(f) f.LastWriteTime >= start))
+    End Sub
+
 End Class

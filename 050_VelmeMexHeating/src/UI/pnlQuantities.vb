@@ -127,7 +127,18 @@ Namespace UI
     End Function
 
     Private Sub PrintReport()
-
+      Dim doc As New Documents.Document("", Documents.Template.Reports("", Nothing), "VelmeMex", "", "", Date.Now, "", True)
+      ' The report is the view the grid shows: the bill of quantities or the list of materials.
+      If _IsBrief Then
+        doc.Sections.Add(New Reports.BOQBrief(doc, _Project))
+      Else
+        doc.Sections.Add(New Reports.BOQAnalytical(doc, _Project))
+      End If
+      doc.Title = doc.Sections(0).Title
+      doc.Sections(0).ForceEvenPageCount = False
+      doc.IsPrintRestricted = Not Licensing.License.Instance.Restrictions.CanPrint
+      doc.IsWatermarked = Licensing.License.Instance.Restrictions.WatermarkedReports
+      Documents.PDFConverter.ProduceAndShow(doc, "", Licensing.License.Instance.WatermarkText1)
     End Sub
 
     Private Sub AutoSizeColumns()
