@@ -38,4 +38,24 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         Assert.IsFalse(report.BreakToBufferTank)
     End Sub
 
+    ''' <summary>The Reports tab's cover holds the project's name, description and engineer.</summary>
+    <TestMethod()> Public Sub Cover_HoldsTheProjectsData()
+        prjh.Description = "Two flats"
+        prjh.Engineers.Add(New VelmeMex.Models.Engineer("Maria", "Papadopoulos"))
+        Dim tree = CType(New VelmeMex.Heating.UI.pnlProjectOutput(prjh).Controls.Find("ReportsTree", True).Single, TreeView)
+        Dim cover = CType(tree.Nodes.Find("Cover", True).Single.Tag, Func(Of VelmeMex.Documents.Section)).Invoke
+        Dim texts = cover.Content.Elements.OfType(Of VelmeMex.Documents.Table).SelectMany(Function(t) t.Cells).Select(Function(c) c.ToString).ToList
+        CollectionAssert.IsSubsetOf({prjh.Name, "Two flats", "Papadopoulos Maria"}, texts)
+    End Sub
+
+    ''' <summary>The bill of quantities' print preview writes its PDF (no viewer here to show it).</summary>
+    <TestMethod()> Public Sub Quantities_PrintPreviewWritesThePdf()
+        Dim start = Date.Now.AddSeconds(-1)
+        Try
+            Call New VelmeMex.Heating.UI.pnlQuantities(prjh).Action("printpreview")
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
+        Assert.IsTrue(New DirectoryInfo(Path.GetTempPath).GetFiles("*.pdf").Any(Function(f) f.LastWriteTime >= start))
+    End Sub
+
 End Class
