@@ -163,5 +163,42 @@ Namespace Tests
         IO.File.Delete(file)
     End Sub
 
+    ''' <summary>A one-page A4 landscape PDF holding the word in 40 pt text, as the drawings' PDF files are.</summary>
+    Private Shared Function LandscapePdf(word As String) As String
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        Dim pdf As New iText.Kernel.Pdf.PdfDocument(New iText.Kernel.Pdf.PdfWriter(IO.File.Create(file)))
+        pdf.SetDefaultPageSize(iText.Kernel.Geom.PageSize.A4.Rotate)
+        Dim layout As New iText.Layout.Document(pdf)
+        layout.Add(New iText.Layout.Element.Paragraph(word).SetFontSize(40))
+        layout.Close()
+        Return file
+    End Function
+
+    Private Shared Function WritePdf(doc As Document) As String
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        Dim converter As New PDFConverter("")
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+        Return file
+    End Function
+
+    ''' <summary>A section after a copied drawing page starts on the page after it, with no blank page between.</summary>
+    <TestMethod()> Public Sub SectionAfterACopiedPageFollowsIt()
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Add(New Paragraph("Before", doc.PlainStyle))
+        Dim drawing As New Section("Drawing", Section.PageOrientations.Landscape)
+        drawing.Content.Add(New PDFPage(LandscapePdf("Drawing")))
+        Dim after As New Section("After")
+        after.Content.Add(New Paragraph("After", doc.PlainStyle))
+        doc.Sections.AddRange({drawing, after})
+        Dim file As String = WritePdf(doc)
+        Using pdf = PdfDocument.Open(file)
+            Assert.AreEqual(3, pdf.NumberOfPages)
+            Assert.AreEqual("After", pdf.GetPage(3).GetWords().First().Text)
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
 End Class
 End Namespace

@@ -217,6 +217,15 @@ namespace iText.Kernel.Pdf
         /// <summary>Size of pages added from now on.</summary>
         public void SetDefaultPageSize(PageSize pageSize) { defaultPageSize = pageSize; }
 
+        /// <summary>Takes the page (1-based number) out of the document.</summary>
+        public void RemovePage(int pageNum)
+        {
+            var page = GetPage(pageNum);
+            page.ReleaseGraphics();
+            Doc.Pages.Remove(page.Page);
+            pages.Remove(page);
+        }
+
         public PdfCatalog GetCatalog() => catalog ?? (catalog = new PdfCatalog(this));
 
         /// <summary>Marks the file as tagged (MarkInfo /Marked true).</summary>

@@ -61,6 +61,13 @@ namespace iText.Layout
             pageHasContent = false;
         }
 
+        /// <summary>Takes the layout's page, the last one and empty, out of the document.</summary>
+        void DropPage()
+        {
+            pdfDocument.RemovePage(pdfDocument.GetNumberOfPages());
+            page = null;
+        }
+
         bool Fits(double height) => y + height <= Bottom + 0.01 || !pageHasContent;
 
         public Document Add(IBlockElement element)
@@ -88,7 +95,10 @@ namespace iText.Layout
         public Document Add(AreaBreak areaBreak)
         {
             if (areaBreak == null) return this;
-            EnsurePage();
+            // The page after the break is a new last page: one follows pages appended after the
+            // layout's page (copied pages) at once, and one that nothing is laid out on yet gives
+            // way to it, so a break leaves no blank page.
+            if (page != null && !pageHasContent && pdfDocument.GetLastPage() == page) DropPage();
             NewPage();
             return this;
         }
