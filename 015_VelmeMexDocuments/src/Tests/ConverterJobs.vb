@@ -200,5 +200,27 @@ Namespace Tests
         IO.File.Delete(file)
     End Sub
 
+    ''' <summary>
+    ''' A landscape drawing set FitToPage, after a portrait section that started a page but added nothing
+    ''' to it, fills a landscape page (as the electrical report's short-circuit drawing does).
+    ''' </summary>
+    <TestMethod()> Public Sub FittedDrawingFillsItsLandscapePage()
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Add(New Paragraph("Before", doc.PlainStyle))
+        Dim empty As New Section("Empty")
+        empty.Content.Add(New Bookmark("Empty"))
+        Dim drawing As New Section("Drawing", Section.PageOrientations.Landscape) With {.Margin = 0}
+        drawing.Content.Add(New PDFPage(LandscapePdf("Drawing")) With {.SizeMode = PDFPage.SizeModes.FitToPage})
+        doc.Sections.AddRange({empty, drawing})
+        Dim file As String = WritePdf(doc)
+        Using pdf = PdfDocument.Open(file)
+            Dim page = pdf.GetPage(pdf.NumberOfPages)
+            Assert.IsTrue(page.Width > page.Height, $"{page.Width} x {page.Height}")
+            ' Without margins the drawing keeps its size: its 40 pt text stays 40 pt.
+            Assert.AreEqual(40, page.GetWords().First(Function(w) w.Text = "Drawing").Letters(0).PointSize, 1)
+        End Using
+        IO.File.Delete(file)
+    End Sub
+
 End Class
 End Namespace

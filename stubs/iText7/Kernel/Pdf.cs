@@ -217,6 +217,8 @@ namespace iText.Kernel.Pdf
         /// <summary>Size of pages added from now on.</summary>
         public void SetDefaultPageSize(PageSize pageSize) { defaultPageSize = pageSize; }
 
+        public PageSize GetDefaultPageSize() => defaultPageSize;
+
         /// <summary>Takes the page (1-based number) out of the document.</summary>
         public void RemovePage(int pageNum)
         {

@@ -47,10 +47,21 @@ namespace iText.Layout
         double ContentWidth => Math.Max(1, PageWidth - marginLeft - marginRight);
         XGraphics G => page.Graphics;
 
-        /// <summary>Continues on the layout's page, or starts one when there is none or pages were appended after it.</summary>
+        /// <summary>
+        /// Continues on the layout's page, or starts one when there is none or pages were appended after it.
+        /// A page nothing is laid out on yet whose size is not the default page size in force (a section of
+        /// another orientation follows one that added nothing) gives way to a page of that size.
+        /// </summary>
         void EnsurePage()
         {
+            if (page != null && !pageHasContent && pdfDocument.GetLastPage() == page && !HasDefaultSize(page)) DropPage();
             if (page == null || pdfDocument.GetLastPage() != page) NewPage();
+        }
+
+        bool HasDefaultSize(PdfPage p)
+        {
+            var size = pdfDocument.GetDefaultPageSize();
+            return Math.Abs(p.Page.Width.Point - size.GetWidth()) < 0.5 && Math.Abs(p.Page.Height.Point - size.GetHeight()) < 0.5;
         }
 
         /// <summary>Adds a page; START_PAGE handlers may change the margins before it is filled.</summary>
@@ -88,6 +99,12 @@ namespace iText.Layout
             if (image == null) return this;
             EnsurePage();
             var box = new ImageBox(image, ContentWidth);
+            // An image that does not fit goes on a new page, sized to that page's width.
+            if (!Fits(box.Height))
+            {
+                NewPage();
+                box = new ImageBox(image, ContentWidth);
+            }
             FlowBox(box, Box.AlignOffset(box.Alignment, ContentWidth - box.Width));
             return this;
         }
