@@ -3,7 +3,8 @@
 // and VectorDraw.Professional.Components.vdDocumentComponent (a document without a control).
 // Plain WinForms controls holding a document. The drawing control paints the active layout's
 // figures through its view (FigurePainter), turns the mouse pixel into the drawing point of the
-// running action before it raises a mouse event, zooms on the wheel and pans on a middle drag.
+// running action before it raises a mouse event, zooms on the wheel, pans on a middle drag and
+// shows the document's ToolTipText in a tooltip beside the cursor.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -161,7 +162,35 @@ namespace VectorDraw.Professional.Control
                 action.Render.Clear();
                 RaiseActionDraw(action, false);
             }
+            UpdateToolTip(e.Location);
             Invalidate();
+        }
+
+        private ToolTip _toolTip;
+
+        /// <summary>
+        /// Shows the document's ToolTipText (set by the handlers of the move) in a tooltip beside the
+        /// cursor, at the document's ToolTipDispProps offset; hides it when the text is cleared.
+        /// </summary>
+        private void UpdateToolTip(Point pixel)
+        {
+            string text = _document?.ToolTipText ?? "";
+            if (_toolTip == null)
+            {
+                if (text == "") return;
+                _toolTip = new ToolTip();
+                Disposed += (s, e) => _toolTip.Dispose();
+            }
+            if (text == "")
+            {
+                if (_toolTip.GetToolTip(this) == "") return;
+                _toolTip.SetToolTip(this, null);
+                _toolTip.Hide(this);
+                return;
+            }
+            _toolTip.SetToolTip(this, text);
+            var offset = _document.ToolTipDispProps.ToolTipOffset;
+            _toolTip.Show(text, this, pixel.X + offset.X, pixel.Y + offset.Y);
         }
 
         /// <summary>The wheel zooms about the point under the mouse (0.8 of the view a notch in, 1.25 out).</summary>
@@ -181,7 +210,12 @@ namespace VectorDraw.Professional.Control
             if (!c) base.OnMouseWheel(e);
         }
 
-        protected override void OnMouseLeave(EventArgs e) { bool c = false; vdMouseLeave?.Invoke(e, ref c); if (!c) base.OnMouseLeave(e); }
+        protected override void OnMouseLeave(EventArgs e)
+        {
+            bool c = false; vdMouseLeave?.Invoke(e, ref c);
+            if (!c) base.OnMouseLeave(e);
+            _toolTip?.Hide(this);
+        }
     }
 }
 

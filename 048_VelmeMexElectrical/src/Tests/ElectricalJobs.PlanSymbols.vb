@@ -146,5 +146,28 @@ Namespace Tests
             Dim line As New CableLine(PlanProject.Building.ActiveFloor)
             Assert.AreEqual("Cable line", line("English"))
         End Sub
+
+        ''' <summary>The plan's drawing control, moved over by the test.</summary>
+        Private Class HoveredPlan
+            Inherits VectorDraw.Professional.Control.VectorDrawBaseControl
+            Public Sub Hover(x As Integer, y As Integer)
+                OnMouseMove(New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
+            End Sub
+        End Class
+
+        ''' <summary>The tooltip the tools set on the plan's document (a cable route's, hovered) shows over the plan, and goes when cleared.</summary>
+        <TestMethod()> Public Sub PlanShowsTheDocumentsTooltip()
+            Using host As New Form, plan As New HoveredPlan With {.Dock = DockStyle.Fill}
+                host.Controls.Add(plan)
+                host.Show()
+                plan.ActiveDocument.ToolTipText = "3x(NYA 1x25) / DB1"
+                plan.Hover(40, 40)
+                Dim tip = CType(GetType(VectorDraw.Professional.Control.VectorDrawBaseControl).GetField("_toolTip", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).GetValue(plan), ToolTip)
+                Assert.AreEqual("3x(NYA 1x25) / DB1", tip.GetToolTip(plan))
+                plan.ActiveDocument.ToolTipText = ""
+                plan.Hover(60, 60)
+                Assert.AreEqual("", tip.GetToolTip(plan))
+            End Using
+        End Sub
     End Class
 End Namespace
