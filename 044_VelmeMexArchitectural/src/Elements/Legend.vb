@@ -8,6 +8,7 @@ Namespace Elements
 ''' </summary>
 Public Class Legend
     Inherits Element
+    Implements IHasResources
 
     Protected _TopLeft As New Point
     Protected _Scale As New TDouble(1, , "N3", 0.001, 1000, 0.1, , , True, "Cat_Appearance")
@@ -21,6 +22,16 @@ Public Class Legend
         _Scale.Value = scale
         Me.Floor = floor
     End Sub
+
+    ''' <summary>
+    ''' The strings file (langres\ObjectInfo) of the legend's property names and categories, which
+    ''' the symbols legends of both programs share.
+    ''' </summary>
+    Public Overridable ReadOnly Property ResourceFile As String Implements IHasResources.ResourceFile
+        Get
+            Return "Architectural.Elements.Legend"
+        End Get
+    End Property
 
     Public Overrides ReadOnly Property Domain As Domains
         Get

@@ -18,7 +18,7 @@ Namespace Elements
 ''' </summary>
 Public Class Wall
     Inherits Element
-    Implements IHasConstructionType, INeedsInitialization
+    Implements IHasConstructionType, INeedsInitialization, IHasResources
 
 #Region "Enums and argument classes"
     ''' <summary>
@@ -126,6 +126,15 @@ Public Class Wall
         If updateGeometry Then Me.UpdateGeometry(New UpdateWallGeometryArguments(True))
     End Sub
 
+    ''' <summary>
+    ''' The strings file (langres\ObjectInfo) of the wall's property names and categories.
+    ''' </summary>
+    Public ReadOnly Property ResourceFile As String Implements IHasResources.ResourceFile
+        Get
+            Return "Architectural.Elements.Wall"
+        End Get
+    End Property
+
     Public Sub Initialize() Implements INeedsInitialization.Initialize
         UpdateGeometry(New UpdateWallGeometryArguments(True))
     End Sub
@@ -206,12 +215,14 @@ Public Class Wall
         End Set
     End Property
 
+    <PropertyCategory("General")>
     Public ReadOnly Property AbsoluteBottom As Double
         Get
             Return If(Floor Is Nothing, 0, Floor.Elevation) + Elevation
         End Get
     End Property
 
+    <PropertyCategory("General")>
     Public ReadOnly Property AbsoluteTop As Double
         Get
             Return AbsoluteBottom + Height
@@ -272,6 +283,7 @@ Public Class Wall
     ''' <summary>
     ''' The thickness of the construction type; 0 while the wall has none.
     ''' </summary>
+    <PropertyCategory("General")>
     Public ReadOnly Property Thickness As Double
         Get
             If ConstructionType Is Nothing Then Return 0
@@ -279,12 +291,14 @@ Public Class Wall
         End Get
     End Property
 
+    <PropertyCategory("Energy")>
     Public ReadOnly Property U_mode_IndexName As String
         Get
             Return ConstructionType?.U_mode_IndexName
         End Get
     End Property
 
+    <PropertyCategory("Energy")>
     Public ReadOnly Property UmaxCategoryName As String
         Get
             Return ConstructionType?.UmaxCategoryName
@@ -294,6 +308,7 @@ Public Class Wall
     ''' <summary>
     ''' The heat-loss coefficient of the wall's construction type, W/m²K; 0 while it has none.
     ''' </summary>
+    <PropertyCategory("Energy")>
     Public ReadOnly Property U As Double
         Get
             If ConstructionType Is Nothing Then Return 0
@@ -304,6 +319,7 @@ Public Class Wall
     ''' <summary>
     ''' The highest U the wall's construction type may have, W/m²K; 0 while it has none.
     ''' </summary>
+    <PropertyCategory("Energy")>
     Public ReadOnly Property Umax As Double
         Get
             If ConstructionType Is Nothing Then Return 0
@@ -637,18 +653,21 @@ Public Class Wall
     ''' The lengths in plan of the left face, the right face and the axis, as the property grid
     ''' shows them.
     ''' </summary>
+    <PropertyCategory("Dimensions")>
     Public ReadOnly Property LeftLength As Double
         Get
             Return LeftLine.Length2D
         End Get
     End Property
 
+    <PropertyCategory("Dimensions")>
     Public ReadOnly Property RightLength As Double
         Get
             Return RightLine.Length2D
         End Get
     End Property
 
+    <PropertyCategory("Dimensions")>
     Public ReadOnly Property MiddleLength As Double
         Get
             Return Length
@@ -688,6 +707,7 @@ Public Class Wall
     ''' <summary>
     ''' The azimuth of the exterior face, in degrees clockwise from north.
     ''' </summary>
+    <PropertyCategory("General")>
     Public ReadOnly Property OrientationAngle As Double
         Get
             Dim a = NorthAngleDegrees - OutwardDrawingAngleDegrees
