@@ -7,6 +7,7 @@ Imports VelmeMex.Piping.Products
 Imports VelmeMex.Heating.Products
 Imports VelmeMex.TSystem.ComponentModel.Validations
 Imports VelmeMex.WindowsForms
+Imports VelmeMex.Localization.Attributes
 
 Namespace Elements
 
@@ -164,6 +165,7 @@ Public Class FanCoilUnit
         End Set
     End Property
 
+    <PropertyCategory("Model")>
     Public ReadOnly Property Weight As Double
         Get
             Return If(Model?.KG, 0)
@@ -315,18 +317,21 @@ Public Class FanCoilUnit
         Return points.Concat(spigots).ToList
     End Function
 
+    <PropertyCategory("Fan")>
     Public ReadOnly Property FanAirFlow As String
         Get
             Return If(Model?.GetFanAirFlow(FanSpeed, Project.Units.Unit_AirFlowRate), "-")
         End Get
     End Property
 
+    <PropertyCategory("Fan")>
     Public ReadOnly Property SoundPressureLevel As String
         Get
             Return If(Model?.GetSoundPressureLevel(FanSpeed), "-")
         End Get
     End Property
 
+    <PropertyCategory("Fan")>
     Public ReadOnly Property SoundPowerLevel As String
         Get
             Return If(Model?.GetSoundPowerLevel(FanSpeed), "-")
@@ -366,6 +371,7 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The return air diffuser a duct joins to the unit's inlet, or Nothing.
     ''' </summary>
+    <PropertyCategory("PlenumBox")>
     Public ReadOnly Property ConnectedToReturnAirDiffuser As AirDiffuser
         Get
             Return ConnectedDiffuser(DiffuserOperation.ReturnAir)
@@ -375,6 +381,7 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The supply air diffuser a duct joins to the unit's outlet, or Nothing.
     ''' </summary>
+    <PropertyCategory("PlenumBox")>
     Public ReadOnly Property ConnectedToSupplyAirDiffuser As AirDiffuser
         Get
             Return ConnectedDiffuser(DiffuserOperation.SupplyAir)
@@ -385,30 +392,35 @@ Public Class FanCoilUnit
     ''' The air pressure drops of the diffusers (their model's at the unit's air flow) and of the
     ''' flexible ducts (their length by the project's flexible duct friction loss).
     ''' </summary>
+    <PropertyCategory("AirPressureDrop")>
     Public ReadOnly Property DpAir_ReturnDiffuser As Double
         Get
             Return If(ConnectedToReturnAirDiffuser?.Model?.GetDptByInterpolation(AirFlow), 0)
         End Get
     End Property
 
+    <PropertyCategory("AirPressureDrop")>
     Public ReadOnly Property DpAir_ReturnDuct As Double
         Get
             Return AirDucts(DiffuserOperation.ReturnAir).Sum(Function(p) p.Length) * Project.PipeSettings.FlexibleDuctAirFrictionLoss
         End Get
     End Property
 
+    <PropertyCategory("AirPressureDrop")>
     Public ReadOnly Property DpAir_SupplyDiffuser As Double
         Get
             Return If(ConnectedToSupplyAirDiffuser?.Model?.GetDptByInterpolation(AirFlow), 0)
         End Get
     End Property
 
+    <PropertyCategory("AirPressureDrop")>
     Public ReadOnly Property DpAir_SupplyDuct As Double
         Get
             Return AirDucts(DiffuserOperation.SupplyAir).Sum(Function(p) p.Length) * Project.PipeSettings.FlexibleDuctAirFrictionLoss
         End Get
     End Property
 
+    <PropertyCategory("AirPressureDrop")>
     Public ReadOnly Property DpAir_Total As Double
         Get
             Return DpAir_ReturnDiffuser + DpAir_ReturnDuct + DpAir_SupplyDiffuser + DpAir_SupplyDuct
@@ -418,6 +430,7 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The external static pressure the fan must give: the air side's total pressure drop.
     ''' </summary>
+    <PropertyCategory("AirPressureDrop")>
     Public ReadOnly Property FanStaticPressure As Double
         Get
             Return DpAir_Total
@@ -461,6 +474,7 @@ Public Class FanCoilUnit
         End Set
     End Property
 
+    <PropertyCategory("General")>
     Public ReadOnly Property RoomQnCT As Double
         Get
             Return If(Room?.QnCT, 0)
@@ -476,12 +490,14 @@ Public Class FanCoilUnit
         End Set
     End Property
 
+    <PropertyCategory("Heating")>
     Public ReadOnly Property HeatingWaterTemperature As Double
         Get
             Return Project.HeatingSettings.Thita_V_H_FCU
         End Get
     End Property
 
+    <PropertyCategory("Cooling")>
     Public ReadOnly Property CoolingWaterTemperature As Double
         Get
             Return Project.HeatingSettings.Thita_V_C_FCU
@@ -507,6 +523,7 @@ Public Class FanCoilUnit
         End Get
     End Property
 
+    <PropertyCategory("Heating")>
     Public ReadOnly Property PcHText As String
         Get
             Return $"{Pc_H:N0} {UnitW}"
@@ -516,6 +533,7 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The total cooling output at the project's chilled water temperature [W].
     ''' </summary>
+    <PropertyCategory("Cooling")>
     Public ReadOnly Property QnCT As Double
         Get
             Return If(Model?.GetPc_CT(FanSpeed, CoolingWaterTemperature), 0)
@@ -525,6 +543,7 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The sensible cooling output at the project's chilled water temperature [W].
     ''' </summary>
+    <PropertyCategory("Cooling")>
     Public ReadOnly Property QnCS As Double
         Get
             Return If(Model?.GetPc_CS(FanSpeed, CoolingWaterTemperature), 0)
@@ -534,6 +553,7 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The water flow the model's rating gives in heating, in the circuit flow unit.
     ''' </summary>
+    <PropertyCategory("Heating")>
     Public ReadOnly Property Gwc_H_FromModel As Double
         Get
             Return If(Model?.GetGwc_H(FanSpeed, HeatingWaterTemperature, Project.Units), 0)
@@ -544,6 +564,7 @@ Public Class FanCoilUnit
     ''' The water flow that carries the unit's share of the room's heat load at the heating water
     ''' temperature drop, in the circuit flow unit.
     ''' </summary>
+    <PropertyCategory("General")>
     Public ReadOnly Property Gwc_H_FromRoom As Double
         Get
             Dim sigmaH = Project.HeatingSettings.Sigma_H_FCU
@@ -556,6 +577,7 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The project's heating water temperature drop of the fan coil units [K].
     ''' </summary>
+    <PropertyCategory("General")>
     Public ReadOnly Property Sigma_H As Double
         Get
             Return Project.HeatingSettings.Sigma_H_FCU
@@ -565,12 +587,14 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The project's chilled water temperature rise of the fan coil units [K].
     ''' </summary>
+    <PropertyCategory("General")>
     Public ReadOnly Property Sigma_C As Double
         Get
             Return Project.HeatingSettings.Sigma_C_FCU
         End Get
     End Property
 
+    <PropertyCategory("General")>
     Public ReadOnly Property RoomQnCS As Double
         Get
             Return If(Room?.QnCS, 0)
@@ -581,6 +605,7 @@ Public Class FanCoilUnit
     ''' The water flow that carries the unit's share of the room's total cooling load at the
     ''' chilled water temperature rise, in the circuit flow unit.
     ''' </summary>
+    <PropertyCategory("General")>
     Public ReadOnly Property Gwc_C_FromRoom As Double
         Get
             If Sigma_C <= 0 Then Return 0
@@ -592,18 +617,21 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The water flow the model's rating gives in cooling, in the circuit flow unit.
     ''' </summary>
+    <PropertyCategory("Cooling")>
     Public ReadOnly Property Gwc_C_FromModel As Double
         Get
             Return If(Model?.GetGwc_C(FanSpeed, CoolingWaterTemperature, Project.Units), 0)
         End Get
     End Property
 
+    <PropertyCategory("Cooling")>
     Public ReadOnly Property Pc_CTText As String
         Get
             Return $"{QnCT:N0} {UnitW}"
         End Get
     End Property
 
+    <PropertyCategory("Cooling")>
     Public ReadOnly Property Pc_CSText As String
         Get
             Return $"{QnCS:N0} {UnitW}"
@@ -629,30 +657,35 @@ Public Class FanCoilUnit
     ''' <summary>
     ''' The water pressure drop of the coil in heating [kPa].
     ''' </summary>
+    <PropertyCategory("Heating")>
     Public ReadOnly Property Dpwc_H As Double
         Get
             Return If(Model?.GetDpwc_H(FanSpeed, HeatingWaterTemperature), 0)
         End Get
     End Property
 
+    <PropertyCategory("Cooling")>
     Public ReadOnly Property Dpwc_C As Double
         Get
             Return If(Model?.GetDpwc_C(FanSpeed, CoolingWaterTemperature), 0)
         End Get
     End Property
 
+    <PropertyCategory("Calculations")>
     Public Overrides ReadOnly Property PD_without_valves As Double
         Get
             Return Units.UnitConverter.Convert(Dpwc_H, VelmeMex.Units.WaterPressureDrop.kPa, Project.Units.Unit_WaterPressureDrop)
         End Get
     End Property
 
+    <PropertyCategory("RatedCooling")>
     Public ReadOnly Property Pn_CT_7_12 As String
         Get
             Return If(Model?.getPn_CT_7_12(FanSpeed, Project.Units.Unit_Power), "-")
         End Get
     End Property
 
+    <PropertyCategory("RatedCooling")>
     Public ReadOnly Property Pn_CS_7_12 As String
         Get
             Return If(Model?.GetPn_CS_7_12(FanSpeed, Project.Units.Unit_Power), "-")
@@ -663,48 +696,56 @@ Public Class FanCoilUnit
     ''' The rated water flows at the fan speed, in the circuit flow unit, and the rated water
     ''' pressure drops [kPa].
     ''' </summary>
+    <PropertyCategory("RatedCooling")>
     Public ReadOnly Property Gwn_C_7_12 As Double
         Get
             Return If(Model?.GetGwn_C_7_12_ConvertToCircuitFlowRate(FanSpeed, Project.Units), 0)
         End Get
     End Property
 
+    <PropertyCategory("RatedCooling")>
     Public ReadOnly Property Dpn_C_7_12 As Double
         Get
             Return If(Model?.GetDpn_C_7_12(FanSpeed), 0)
         End Get
     End Property
 
+    <PropertyCategory("RatedHeating_50_45")>
     Public ReadOnly Property Gwn_H_50_45 As Double
         Get
             Return If(Model?.GetGwn_H_50_45_ConvertToCircuitFlowRate(FanSpeed, Project.Units), 0)
         End Get
     End Property
 
+    <PropertyCategory("RatedHeating_50_45")>
     Public ReadOnly Property Dpn_H_50_45 As Double
         Get
             Return If(Model?.GetDpn_H_50_45(FanSpeed), 0)
         End Get
     End Property
 
+    <PropertyCategory("RatedHeating_70_60")>
     Public ReadOnly Property Gwn_H_70_60 As Double
         Get
             Return If(Model?.GetGwn_H_70_60_ConvertToCircuitFlowRate(FanSpeed, Project.Units), 0)
         End Get
     End Property
 
+    <PropertyCategory("RatedHeating_70_60")>
     Public ReadOnly Property Dpn_H_70_60 As Double
         Get
             Return If(Model?.GetDpn_H_70_60(FanSpeed), 0)
         End Get
     End Property
 
+    <PropertyCategory("RatedHeating_70_60")>
     Public ReadOnly Property Pn_H_70_60 As String
         Get
             Return If(Model?.GetPn_H_70_60(FanSpeed, Project.Units.Unit_Power), "-")
         End Get
     End Property
 
+    <PropertyCategory("RatedHeating_50_45")>
     Public ReadOnly Property Pn_H_50_45 As String
         Get
             Return If(Model?.GetPn_H_50_45(FanSpeed, Project.Units.Unit_Power), "-")

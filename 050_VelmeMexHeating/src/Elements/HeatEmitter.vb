@@ -15,6 +15,7 @@ Imports VelmeMex.Heating.Products
 Imports VelmeMex.Piping.Products.ElementAccessories
 Imports VectorDraw.Professional.vdPrimaries
 Imports VectorDraw.Professional.vdObjects
+Imports VelmeMex.Localization.Attributes
 
 #End Region
 
@@ -177,6 +178,7 @@ Namespace Elements
         ''' <summary>
         ''' The heat load of the room [W]; 0 outside any room.
         ''' </summary>
+        <PropertyCategory("General")>
         Public ReadOnly Property RoomQN As Double
             Get
                 Return If(Room?.QN, 0)
@@ -196,6 +198,7 @@ Namespace Elements
         ''' <summary>
         ''' The flat of the room the emitter stands in; "-" when there is none.
         ''' </summary>
+        <PropertyCategory("General")>
         Public Overridable ReadOnly Property FlatName As String
             Get
                 Return If(Room?.ArchRoom?.Flat?.Name, "-")
@@ -269,12 +272,14 @@ Namespace Elements
             End Get
         End Property
 
+        <PropertyCategory("Model")>
         Public ReadOnly Property ModelBrandName As String
             Get
                 Return ProductTable?.ManufacturerName
             End Get
         End Property
 
+        <PropertyCategory("Model")>
         Public ReadOnly Property ModelSeriesName As String
             Get
                 Return ProductTable?.CategoryName
@@ -284,12 +289,14 @@ Namespace Elements
         ''' <summary>
         ''' The model's data sheet link and web search text, shown in the property grid.
         ''' </summary>
+        <PropertyCategory("Model")>
         Public ReadOnly Property ModelURL As String
             Get
                 Return ProductModel?.ModelURL
             End Get
         End Property
 
+        <PropertyCategory("Model")>
         Public ReadOnly Property ModelGSearch As String
             Get
                 Return ProductModel?.ModelGSearch
@@ -369,6 +376,7 @@ Namespace Elements
         ''' Millimetres are shown as whole numbers, any other unit as inches with two decimals, in
         ''' the order length x height x depth.
         ''' </summary>
+        <PropertyCategory("Model")>
         Public ReadOnly Property ModelDimensions As String
             Get
                 If Project.Units.Unit_Dimensions = VelmeMex.Units.Dimensions.mm Then
@@ -482,6 +490,7 @@ Namespace Elements
         ''' The pressure drop of the valves and accessories that have a KVs value, Σ (G/KVs)², in
         ''' the project's water pressure drop unit.
         ''' </summary>
+        <PropertyCategory("Calculations")>
         Public ReadOnly Property Sum_Dp_TA As Double
             Get
                 Return Units.UnitConverter.Convert(_Sum_Dp_TA, VelmeMex.Units.WaterPressureDrop.kPa, Project.Units.Unit_WaterPressureDrop)
@@ -497,6 +506,7 @@ Namespace Elements
         ''' <summary>
         ''' The emitter's whole pressure drop: its own plus that of its valves.
         ''' </summary>
+        <PropertyCategory("Calculations")>
         Public ReadOnly Property Dp_total As Double
             Get
                 Return PD_without_valves + Sum_Dp_TA
@@ -570,6 +580,7 @@ Namespace Elements
             End Get
         End Property
 
+        <PropertyCategory("General")>
         Public ReadOnly Property PipeRouteName As String
             Get
                 Return If(PipeRoute?.Name, "-")
