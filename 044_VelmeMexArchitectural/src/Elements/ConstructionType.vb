@@ -5,6 +5,7 @@ Imports VelmeMex.Applications
 Imports VelmeMex.Reflection
 Imports VelmeMex.TSystem
 Imports SimpleLocalization = VelmeMex.Applications.SimpleLocalization
+Imports VelmeMex.Localization.Attributes
 
 Namespace Elements
     ''' <summary>
@@ -368,6 +369,7 @@ Namespace Elements
         ''' The internal surface resistance: the R of an air film that is the first layer; 0 when
         ''' there is none.
         ''' </summary>
+        <PropertyCategory("ThermalProperties")>
         Public ReadOnly Property Ri As Double
             Get
                 Dim first = Details.FirstOrDefault
@@ -380,6 +382,7 @@ Namespace Elements
         ''' The external surface resistance: the R of an air film that is the last layer; 0 when
         ''' there is none.
         ''' </summary>
+        <PropertyCategory("ThermalProperties")>
         Public ReadOnly Property Ra As Double
             Get
                 Dim last = Details.LastOrDefault
@@ -392,6 +395,7 @@ Namespace Elements
         ''' The internal surface resistance of EN ISO 6946 for the element's heat flow: 0.13 m²K/W
         ''' horizontal (walls, columns, beams), 0.10 upwards (roofs), 0.17 downwards (slabs).
         ''' </summary>
+        <PropertyCategory("ThermalProperties")>
         Public ReadOnly Property Ri_iso As Double
             Get
                 Select Case ElementType
@@ -405,6 +409,7 @@ Namespace Elements
         ''' <summary>
         ''' The external surface resistance of EN ISO 6946, 0.04 m²K/W for every heat flow.
         ''' </summary>
+        <PropertyCategory("ThermalProperties")>
         Public ReadOnly Property Ra_iso As Double
             Get
                 Return 0.04
@@ -415,6 +420,7 @@ Namespace Elements
         ''' The external surface resistance the solar gains (Alpha_sc) act through: the outer air
         ''' film's, else the standard one.
         ''' </summary>
+        <PropertyCategory("SolarRadiation")>
         Public ReadOnly Property Rse As Double
             Get
                 Return If(Ra > 0, Ra, Ra_iso)
@@ -424,6 +430,7 @@ Namespace Elements
         ''' <summary>
         ''' The U as a share of the nearest prototype's U; 0 without a prototype.
         ''' </summary>
+        <PropertyCategory("TransferFunction")>
         Public ReadOnly Property RatioU As Double
             Get
                 If PrototypeNearestU <= 0 Then Return 0
@@ -453,6 +460,7 @@ Namespace Elements
         ''' The sum of the layer thicknesses (air films count 0); the entered thickness while the
         ''' type has no layers.
         ''' </summary>
+        <PropertyCategory("Dimensions")>
         Public Property Thickness As Double
             Get
                 If Details.Count = 0 Then Return _UserThickness.Value
@@ -479,6 +487,7 @@ Namespace Elements
         ''' Weight per square metre: Σ density × thickness of the layers (air films excluded); the
         ''' entered weight while the type has no layers.
         ''' </summary>
+        <PropertyCategory("Dimensions")>
         Public Property Weight As Double
             Get
                 If Details.Count = 0 Then Return _UserWeight.Value
