@@ -31,10 +31,11 @@ Public Class Folders
     End Sub
 
     ''' <summary>
-    ''' Creates the folders the program writes into, where they are missing.
+    ''' Creates the folders the program writes into, where they are missing, its folder in the
+    ''' user's documents (MyDocumentsFolder) among them.
     ''' </summary>
     Public Sub Initialize()
-        For Each folder In {GetAppDataRootVelmeMexFolder(), GetAppDataFolder(), UserLibrariesFolder(), GetTempFolder()}
+        For Each folder In {GetAppDataRootVelmeMexFolder(), GetAppDataFolder(), UserLibrariesFolder(), MyDocumentsFolder(), GetTempFolder()}
             If Not Directory.Exists(folder) Then Directory.CreateDirectory(folder)
         Next
     End Sub

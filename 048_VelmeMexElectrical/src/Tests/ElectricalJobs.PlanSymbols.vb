@@ -142,6 +142,19 @@ Namespace Tests
             Assert.IsTrue(doc.Sections(0).Content.Elements.Count > 0)
         End Sub
 
+        <TestMethod()> Public Sub PVStringReportIsWrittenIntoTheDocumentsFolder()
+            ' The program makes its folder in the user's documents when it starts (Folders.Initialize).
+            Dim folders = VelmeMex.Applications.Application.Current.Folders
+            Dim docs = folders.MyDocumentsFolder()
+            If IO.Directory.Exists(docs) AndAlso Not IO.Directory.EnumerateFileSystemEntries(docs).Any() Then IO.Directory.Delete(docs)
+            folders.Initialize()
+            Dim project As New ElectricalProject("Job PV report file", ElectricalStandard.HD384, "")
+            Tools.PV_StringTool.ProduceReport(StringInAthens(project), project, False)
+            Dim file = IO.Path.Combine(docs, "PV string energy output.pdf")
+            Assert.IsTrue(IO.File.Exists(file), file)
+            IO.File.Delete(file)
+        End Sub
+
         <TestMethod()> Public Sub UnassignedCableLineIsDescribedByItsName()
             Dim line As New CableLine(PlanProject.Building.ActiveFloor)
             Assert.AreEqual("Cable line", line("English"))
