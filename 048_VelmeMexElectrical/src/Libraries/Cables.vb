@@ -30,7 +30,10 @@ Namespace Libraries
         End Sub
 
         Public Sub New(ByVal type As LibraryType)
-            MyBase.New(type)
+            ' A Recent library is the user's library: the recent cable types the cable dialogs list
+            ' are its favourites, kept in its file.
+            MyBase.New(If(type = LibraryType.Recent, LibraryType.User, type))
+            type = Me.Type
 
             Select Case type
                 Case LibraryType.VelmeMex

@@ -166,6 +166,18 @@ Namespace Tests
             Assert.AreEqual(-1.0, device.TrippingTime(10).A)
         End Sub
 
+        <TestMethod()> Public Sub CableTypePickedFromTheLibraryIsARecentOne()
+            ' The IEC 60364 cable dialog lists the recent cable types; its library button adds one.
+            Using frm As New Libraries.UI.frmSelectCableType(NodeTypeID.LowVoltage)
+                frm.Show()
+                Dim picked = frm.SelectedCableType
+                frm.OK_Button.PerformClick()
+                Dim recent As New Libraries.Cables(VelmeMex.Libraries.LibraryType.Recent)
+                recent.ResolveFavorites(Libraries.Cables.SharedLib())
+                Assert.IsTrue(recent.IsCableTypeFavorite(picked), picked.Designation)
+            End Using
+        End Sub
+
 
         ''' <summary>The distribution panel of the program's window, with the project's first board selected.</summary>
         Private Shared Function DistributionWithBoard(ByRef board As Pinakas) As UI.pnlDistribution

@@ -63,7 +63,8 @@ Namespace Libraries.UI
             recent.ResolveFavorites(Cables.SharedLib())
             If Not recent.IsCableTypeFavorite(ct) Then
                 Dim fav As New Favorite(Of CableType)()
-                fav.LibType = LibraryType.Owner
+                ' The type lies in the shared library, where ResolveFavorites finds it again.
+                fav.LibType = LibraryType.VelmeMex
                 fav.ReferenceGuid = ct.guid.ToString
                 fav.Reference = ct
                 fav.Description = ct.Name
