@@ -459,13 +459,14 @@ Public Class ProtectiveDeviceSettings
                     End If
                     Return Curve.LowerCurve
                 Case Libraries.CharacteristicDevice.CurvesTypes.Delay,
-                        Libraries.CharacteristicDevice.CurvesTypes.Ics
+                        Libraries.CharacteristicDevice.CurvesTypes.Ics,
+                        Libraries.CharacteristicDevice.CurvesTypes.letThroughEnergy
                     Dim Curve As New Libraries.CharacteristicCurve(ProtectiveDevice.CharacteristicsGroup.GetDevice(ProtectiveDevice.ProtectiveDeviceIn).Item(CurveKind))
                     Return Curve.LowerCurve
             End Select
 
-            ' Curve kinds other than Tripping, Delay and Ics give an empty list, so GetPolyline
-            ' then returns a polyline with no vertexes.
+            ' Curve kinds other than Tripping, Delay, Ics and the let-through energy give an empty
+            ' list, so GetPolyline then returns a polyline with no vertexes.
             Return New ExtendedList(Of Point)
         End Get
     End Property
@@ -482,7 +483,8 @@ Public Class ProtectiveDeviceSettings
                     End If
                     Return Curve.UpperCurve
                 Case Libraries.CharacteristicDevice.CurvesTypes.Delay,
-                        Libraries.CharacteristicDevice.CurvesTypes.Ics
+                        Libraries.CharacteristicDevice.CurvesTypes.Ics,
+                        Libraries.CharacteristicDevice.CurvesTypes.letThroughEnergy
                     Dim Curve As New Libraries.CharacteristicCurve(ProtectiveDevice.CharacteristicsGroup.GetDevice(ProtectiveDevice.ProtectiveDeviceIn).Item(CurveKind))
                     Return Curve.UpperCurve
             End Select

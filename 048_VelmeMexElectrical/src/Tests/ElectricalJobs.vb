@@ -166,6 +166,17 @@ Namespace Tests
             Assert.AreEqual(-1.0, device.TrippingTime(10).A)
         End Sub
 
+        <TestMethod()> Public Sub ShortCircuitConditionTakesTheDevicesLetThroughEnergy()
+            ' Condition 3 (I²t < k²S²): a new feeder's B-curve MCB lets through the I²t of its
+            ' library curve (IEC 60898-1 class 3) at the board's Ik.
+            Dim project As New ElectricalProject("Job I2t", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Cable.CalculateCable(True)
+            Assert.IsTrue(circuit.Cable.I2t > 0, $"I²t {circuit.Cable.I2t} at Ik {board.Ik} kA")
+        End Sub
+
         <TestMethod()> Public Sub CableTypePickedFromTheLibraryIsARecentOne()
             ' The IEC 60364 cable dialog lists the recent cable types; its library button adds one.
             Using frm As New Libraries.UI.frmSelectCableType(NodeTypeID.LowVoltage)
