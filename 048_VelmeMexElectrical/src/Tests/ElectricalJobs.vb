@@ -166,6 +166,29 @@ Namespace Tests
             Assert.AreEqual(-1.0, device.TrippingTime(10).A)
         End Sub
 
+        <TestMethod()> Public Sub ShortCircuitConditionTakesTheDevicesLetThroughEnergy()
+            ' Condition 3 (I²t < k²S²): a new feeder's B-curve MCB lets through the I²t of its
+            ' library curve (IEC 60898-1 class 3) at the board's Ik.
+            Dim project As New ElectricalProject("Job I2t", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Cable.CalculateCable(True)
+            Assert.IsTrue(circuit.Cable.I2t > 0, $"I²t {circuit.Cable.I2t} at Ik {board.Ik} kA")
+        End Sub
+
+        <TestMethod()> Public Sub CableTypePickedFromTheLibraryIsARecentOne()
+            ' The IEC 60364 cable dialog lists the recent cable types; its library button adds one.
+            Using frm As New Libraries.UI.frmSelectCableType(NodeTypeID.LowVoltage)
+                frm.Show()
+                Dim picked = frm.SelectedCableType
+                frm.OK_Button.PerformClick()
+                Dim recent As New Libraries.Cables(VelmeMex.Libraries.LibraryType.Recent)
+                recent.ResolveFavorites(Libraries.Cables.SharedLib())
+                Assert.IsTrue(recent.IsCableTypeFavorite(picked), picked.Designation)
+            End Using
+        End Sub
+
 
         ''' <summary>The distribution panel of the program's window, with the project's first board selected.</summary>
         Private Shared Function DistributionWithBoard(ByRef board As Pinakas) As UI.pnlDistribution
