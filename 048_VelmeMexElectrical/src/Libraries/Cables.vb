@@ -30,9 +30,9 @@ Namespace Libraries
         End Sub
 
         Public Sub New(ByVal type As LibraryType)
-            ' A Recent library is the user's library: the recent cable types the cable dialogs list
-            ' are its favourites, kept in its file.
-            MyBase.New(If(type = LibraryType.Recent, LibraryType.User, type))
+            ' A Recent or Favorites library is the user's library: the recent and favourite cable
+            ' types the cable dialogs list are its favourites, kept in its file.
+            MyBase.New(If(type = LibraryType.Recent OrElse type = LibraryType.Favorites, LibraryType.User, type))
             type = Me.Type
 
             Select Case type
