@@ -907,4 +907,24 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreSame(fcu, route.ToElement)
         Assert.IsNotNull(route.Model)
     End Sub
+
+    <TestMethod()>
+    Public Sub FlexibleAirDuct_FromASupplyDiffuserToADuctedFCU_JoinsItsSupplySpigot()
+        TestInitialize()
+        Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))
+        Abbreviations.ClickAirDiffuserCeilingSupplyTool()
+        Architectural.Tests.Abbreviations.Click(0, 0)
+        Dim diffuser = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of AirDiffuser).Last
+        Abbreviations.ClickDuctedFanCoilTool()
+        Architectural.Tests.Abbreviations.Click(1, 2)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of FanCoilUnit).Last
+        Architectural.Tests.Abbreviations.ClickTool("FlexibleAirDuct")
+        Architectural.Tests.Abbreviations.Click(diffuser.PipeLinks.First.FinalPort.Point)
+        Architectural.Tests.Abbreviations.Click(0, 1)
+        Architectural.Tests.Abbreviations.Click(fcu.ConnectionOutletSpigots.First.Point)
+        ' A click on the unit's supply spigot finds that spigot, not a return spigot in the same
+        ' plan point: the supply duct runs from it to the diffuser.
+        Dim route = CType(TestBed.Current.project, HeatingProject).PipeRoutes.Single
+        Assert.AreSame(fcu, route.FromElement)
+    End Sub
 End Class
