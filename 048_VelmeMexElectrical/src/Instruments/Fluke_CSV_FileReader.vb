@@ -116,7 +116,7 @@ Namespace Instruments
                     ' [V] Un:x
 
                     Dim sBet As String = GetBetween(s, "L; ; ;", ";", False)
-                    Dim Rins As Double = GetValue(s, "L; ; ;" & sBet & ";", "MOhm;")
+                    Dim Rins As Double = GetValue(s, "L; ; ;", ";MOhm;")
                     Dim Utest As Double = GetValue(s, "Test voltage;", " V")
                     mb.GroupType = Electrical.Elements.Measurement.Types.Riso
                     mb.Measurements.Add(New Instruments.Measurement("R", Rins, "MOhm"))
@@ -129,7 +129,7 @@ Namespace Instruments
                     ' [V] Un:x
 
                     Dim sBet As String = GetBetween(s, "L-PE; ; ;", ";", False)
-                    Dim Rins As Double = GetValue(s, "L-PE; ; ;" & sBet & ";", "MOhm;")
+                    Dim Rins As Double = GetValue(s, "L-PE; ; ;", ";MOhm;")
                     Dim Utest As Double = GetValue(s, "Test voltage;", " V")
                     mb.GroupType = Electrical.Elements.Measurement.Types.Riso
                     mb.Measurements.Add(New Instruments.Measurement("R", Rins, "MOhm"))
@@ -142,7 +142,7 @@ Namespace Instruments
                     ' [V] Un:x
 
                     Dim sBet As String = GetBetween(s, "N-PE; ; ;", ";", False)
-                    Dim Rins As Double = GetValue(s, "N-PE; ; ;" & sBet & ";", "MOhm;")
+                    Dim Rins As Double = GetValue(s, "N-PE; ; ;", ";MOhm;")
                     Dim Utest As Double = GetValue(s, "Test voltage;", " V")
                     mb.GroupType = Electrical.Elements.Measurement.Types.Riso
                     mb.Measurements.Add(New Instruments.Measurement("R", Rins, "MOhm"))
@@ -154,7 +154,7 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS LOW;230,0;V;LIMITS HIGH;265,0;V;LIMITS LOW;47,5;Hz;LIMITS HIGH;51,5;Hz;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;
                     mb.GroupType = Electrical.Elements.Measurement.Types.Voltage
-                    mb.Measurements.Add(New Instruments.Measurement("Ul-n", GetValue(s, "Voltage;L-N; ; ; ;", "V"), "V"))
+                    mb.Measurements.Add(New Instruments.Measurement("Ul-n", GetValue(s, "Voltage;L-N; ; ; ;", ";V"), "V"))
                     mb.Measurements.Add(New Instruments.Measurement("f", GetValue(s, "Frequency;", "Hz"), "Hz"))
                 Case s.ToUpper.Contains("RCD TIME;")
                     'RCD time;11,2;ms;Pass;
@@ -164,7 +164,7 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS RANGE;1;mA;480;mA;LIMITS RCD range;6,00;mA;650,00;mA;LIMITS LOW;230,0;V;LIMITS HIGH;265,0;V;LIMITS LOW;47,5;Hz;LIMITS HIGH;51,5;Hz;
                     mb.GroupType = Electrical.Elements.Measurement.Types.RCD_trip_time
-                    mb.Measurements.Add(New Instruments.Measurement("Id", GetValue(s, "RCD time;", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("T", GetValue(s, "RCD time;", ";ms"), "ms"))
                     mb.Measurements.Add(New Instruments.Measurement("T", GetValue(s, "°;", "ms"), "ms"))
                     mb.Measurements.Add(New Instruments.Measurement("Uc", GetValue(s, "Fault Voltage;", "V"), "V"))
                 Case s.ToUpper.Contains("RCD TRIP CURRENT;")
@@ -197,7 +197,7 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS <;0,5;Ohm;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;;
                     mb.GroupType = Electrical.Elements.Measurement.Types.Continuity
-                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, "x1; ; ;", "Ohm"), "Ohm"))     ' Ω
+                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, "x 1; ; ; ;", ";Ohm"), "Ohm"))     ' Ω
                 Case s.ToUpper.Contains("LOOP IMPEDANCE;L-PE;") AndAlso s.ToUpper.Contains(";EARTH;")
                     'Loop Impedance;L-PE; ; ;0,72;Ohm;Fail;Earth; ;-38,5;Ohm;Pass;COMMENT; ;
                     'Loop Impedance;L-PE; ; ;0,037;Ohm;Pass;PEFC; ;855,00;Ohm;;COMMENT; ;
@@ -209,10 +209,10 @@ Namespace Instruments
                     'OVERRIDE result;Pass;output;8,00,Loop Impedance;L-PE;Ohm;
                     '<OVERRIDES_END VERSION;1>
                     mb.GroupType = Electrical.Elements.Measurement.Types.ZLoop
-                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, ";Earth; ;", " Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("Z", GetValue(s, ";Earth; ;", ";Ohm"), "Ohm"))
                 Case s.ToUpper.Contains("LOOP IMPEDANCE;L-PE;") AndAlso s.ToUpper.Contains(";PEFC;")
                     mb.GroupType = Electrical.Elements.Measurement.Types.ZLINE
-                    mb.Measurements.Add(New Instruments.Measurement("R", GetValue(s, ";PEFC; ;", " Ohm"), "Ohm"))
+                    mb.Measurements.Add(New Instruments.Measurement("Z", GetValue(s, ";PEFC; ;", ";Ohm"), "Ohm"))
 
                 Case Else
                     Return Nothing

@@ -77,13 +77,15 @@ Public Class Metrel_TXT_FileReader
 
     ''' <summary>
     ''' A missing, blank or unparseable value gives 0, which callers treat as not found, so a
-    ''' measured zero looks the same. Limit signs are stripped, so "&gt;500" yields 500.
+    ''' measured zero looks the same. Limit signs are stripped, so "&gt;500" yields 500, and a comma is
+    ''' read as the decimal point, so "200,0" yields 200.
     ''' </summary>
     Private Shared Function GetValue(s As String, sFrom As String, sTo As String) As Double
         Dim t As String = StringFunctions.GetBetween(s, sFrom, sTo, False)
         If t.Trim = "" Then Return 0
         t = Replace(t, ">", "")
         t = Replace(t, "<", "")
+        t = Replace(t, ",", ".")
         Dim value As Double = 0.0
         Double.TryParse(t, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, value)
         Return value

@@ -82,6 +82,16 @@ Namespace Tests
             Assert.AreEqual(1, file.MeasurementGroups().Count)
         End Sub
 
+        ''' <summary>The lines of a Fluke export, written as its reader's comments show them, give their readings.</summary>
+        <TestMethod()> Public Sub FlukeLinesGiveTheirReadings()
+            Dim file = IO.Path.GetTempFileName()
+            IO.File.WriteAllText(file, String.Join(vbCrLf, "Insulation;L-PE; ; ;<2,083;MOhm;<;;;;; 2,500; ; ; ;V;", "Loop Impedance;L-PE; ; ;0,72;Ohm;Fail;Earth; ;-38,5;Ohm;Pass;COMMENT; ;",
+                                                  "Continuity;x 1; ; ; ;0,08;Ohm;Pass;", "RCD time;11,2;ms;Pass;", "Voltage;L-N; ; ; ;218,1;V;Pass;"))
+            Dim read = Instruments.Fluke_CSV_FileReader.GetMeasurements(file).MeasurementGroups.Select(Function(g) FormattableString.Invariant($"{g.Measurements(0).Symbol}={g.Measurements(0).Value}")).ToArray
+            IO.File.Delete(file)
+            CollectionAssert.AreEqual({"R=2.083", "Z=-38.5", "R=0.08", "T=11.2", "Ul-n=218.1"}, read)
+        End Sub
+
         ''' <summary>The readings of a loaded instrument file reach the circuit a group names.</summary>
         <TestMethod()> Public Sub LoadedReadingsReachTheCircuitTheyName()
             Dim project As New ElectricalProject("Job readings", ElectricalStandard.IEC60364, "")
