@@ -178,19 +178,22 @@ Namespace Sketches
             Return New Sketch(fs, figs, selected)
         End Function
 
-        ''' <summary>The symbols legend as a sketch of the drawing.</summary>
+        ''' <summary>The symbols legend as a sketch of the drawing; the legend takes the box it is drawn in.</summary>
         Public Function GetSketch2d(legend As SymbolsLegend, selected As Boolean, sketchType As Sketcher2D.SketchType) As Sketch
             Dim figs = GetSymbolsLegend2dFigures(legend)
             If selected Then
                 Dim c = Sketcher2D.GetProperPenColor2D(selected, sketchType)
                 figs.ForEach(Sub(f) f.PenColor.SystemColor = c)
             End If
+            legend.SetBoundingBox(vdUtil.Figures.GetBoundingBox(figs))
             Return New Sketch(legend, figs, selected)
         End Function
 
         ''' <summary>
         ''' The symbols legend: one row per kind of symbol on the floor (its name), with the count
-        ''' where the legend gives quantities, from the legend's top-left corner downwards.
+        ''' where the legend gives quantities, from the legend's top-left corner downwards. The
+        ''' per-room legend lists them room by room under each room's name, the symbols in no room
+        ''' last.
         ''' </summary>
         Public Function GetSymbolsLegend2dFigures(legend As SymbolsLegend) As List(Of vdFigure)
             Dim figs As New List(Of vdFigure)
@@ -198,11 +201,19 @@ Namespace Sketches
             Dim h As Double = 0.15 * sc
             Dim p As gPoint = legend.TopLeft.TogPoint
             figs.Add(NewText(_Document, If(String.IsNullOrWhiteSpace(legend.Title), Applications.SimpleLocalization.L("Symbols", "Σύμβολα"), legend.Title), p, h * 1.3, Color.Black))
-            Dim groups = legend.GetFloorSymbols().GroupBy(Function(s) s.SymbolName).OrderBy(Function(g) g.Key).ToList
             Dim showCount As Boolean = legend.Type <> SymbolsLegend.LegendType.DistinctSymbols
-            For i = 0 To groups.Count - 1
-                Dim text As String = If(showCount, $"{groups(i).Key}  x{groups(i).Count}", groups(i).Key)
-                figs.Add(NewText(_Document, text, New gPoint(p.x, p.y - (i + 1) * h * 1.6, p.z), h, Color.Black))
+            Dim perRoom As Boolean = legend.Type = SymbolsLegend.LegendType.QuantitiesPerRoom
+            Dim row As Integer = 1
+            For Each room In legend.GetFloorSymbols().GroupBy(Function(s) If(perRoom, s.Room, Nothing)).OrderBy(Function(r) r.Key Is Nothing).ThenBy(Function(r) r.Key?.Name)
+                If perRoom Then
+                    figs.Add(NewText(_Document, If(room.Key?.Name, Applications.SimpleLocalization.L("No room", "Εκτός δωματίου")), New gPoint(p.x, p.y - row * h * 1.6, p.z), h, Color.Black))
+                    row += 1
+                End If
+                For Each g In room.GroupBy(Function(s) s.SymbolName).OrderBy(Function(x) x.Key)
+                    Dim text As String = If(showCount, $"{g.Key}  x{g.Count}", g.Key)
+                    figs.Add(NewText(_Document, text, New gPoint(p.x + If(perRoom, h, 0), p.y - row * h * 1.6, p.z), h, Color.Black))
+                    row += 1
+                Next
             Next
             Return figs
         End Function

@@ -38,6 +38,18 @@ Namespace Tests
             Assert.IsTrue(s.AnchorPoints.Single().Equals2D(New Point(2, 3, 0), 0.001))
         End Sub
 
+        ''' <summary>The per-room symbols legend lists its floor's symbols under their room, and a click where it is drawn picks it.</summary>
+        <TestMethod()> Public Sub RoomsLegendListsRoomsAndIsPickedWhereDrawn()
+            Dim floor = PlanProject.Building.ActiveFloor
+            Dim s As New eSymbol(New Point(1, 1, 0), "") With {.Floor = floor, .LibSymbol = Symbols.SharedLib.SymbolGroups(0).Symbols(0), .Room = New Architectural.Elements.Room("Kitchen", floor, Nothing)}
+            PlanProject.Building.Elements.Add(s)
+            Dim legend As New SymbolsLegend(SymbolsLegend.LegendType.QuantitiesPerRoom, New Point(20, 20, 0), 1, floor)
+            Dim texts = legend.GetSketch(New VelmeMex.Drawings.Document().vdDoc, False, Architectural.Sketches.Sketcher2D.SketchType.Normal).Figures.OfType(Of VectorDraw.Professional.vdFigures.vdText).Select(Function(t) t.TextString).ToList
+            PlanProject.Building.Elements.Remove(s)
+            CollectionAssert.Contains(texts, "Kitchen")
+            Assert.IsTrue(legend.IsPointInside(New Point(20.2, 20.05, 0), 0))
+        End Sub
+
         <TestMethod()> Public Sub PlacedSocketTakesTheLibraryPower()
             ClickToolAt("SocketsTool", New Point(1, 1, 0))
             Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
