@@ -61,6 +61,14 @@ Public Class pnlFCUSettings
         XControls.Update()
     End Sub
 
+    ''' <summary>
+    ''' The project's settings keep this panel while the project is open, so it takes the project's
+    ''' units again each time it is shown: they may have changed meanwhile.
+    ''' </summary>
+    Private Sub Me_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
+        If Visible Then Localize(VelmeMex.Applications.Application.Current.Language)
+    End Sub
+
     Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
         Get
             Return ResourceFiles.GetResxFiles(Name)

@@ -130,6 +130,14 @@ Public Class pnlFloorHeatingSettings
         _xControls.Update("")
     End Sub
 
+    ''' <summary>
+    ''' The project's settings keep this panel while the project is open, so it takes the project's
+    ''' units again each time it is shown: they may have changed meanwhile.
+    ''' </summary>
+    Private Sub Me_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
+        If Visible Then Localize(VelmeMex.Applications.Application.Current.Language)
+    End Sub
+
     Public ReadOnly Property ResxFiles() As System.Collections.Generic.List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
         Get
             Return VelmeMex.Localization.ResourceFiles.GetResxFiles(Me.Name)

@@ -32,8 +32,21 @@ Public Module UnitsFunctions
     End Property
 
     ''' <summary>
-    ''' Each label in the container (at any depth) whose text is a unit gets the project's unit of
-    ''' the same category, keeping the brackets when it had them.
+    ''' The category a label's name tells: labelUnit, the category's name and an optional number
+    ''' (labelUnitTemperature2), or -1.
+    ''' </summary>
+    Private Function CategoryOfLabel(name As String) As Integer
+        If Not name.StartsWith("labelUnit") Then Return -1
+        Dim category = name.Substring("labelUnit".Length).TrimEnd("0123456789".ToCharArray())
+        If Not [Enum].IsDefined(GetType(VelmeMex.Units.Categories), category) Then Return -1
+        Return CInt([Enum].Parse(GetType(VelmeMex.Units.Categories), category))
+    End Function
+
+    ''' <summary>
+    ''' Each label in the container (at any depth) whose name tells a category (see CategoryOfLabel),
+    ''' or else whose text is a unit, gets the project's unit of that category, keeping the brackets
+    ''' when it had them. The name goes first: the designers leave such labels "xxx", and some
+    ''' texts are units of two categories ("Pa/m" of FrictionLoss and AirFrictionLoss).
     ''' </summary>
     Public Sub ChangeUnitLabelsToProjectUnits(units As VelmeMex.Units, container As Control)
         If units Is Nothing OrElse container Is Nothing Then Return
@@ -42,8 +55,8 @@ Public Module UnitsFunctions
         For Each c As Control In container.Controls
             If TypeOf c Is Label Then
                 Dim text = c.Text.Trim()
-                Dim category As Integer
-                If text <> "" AndAlso UnitCategoryByDescription.TryGetValue(text, category) Then
+                Dim category = CategoryOfLabel(c.Name)
+                If category <> -1 OrElse (text <> "" AndAlso UnitCategoryByDescription.TryGetValue(text, category)) Then
                     Dim inBrackets = text.StartsWith("[") OrElse text.StartsWith("(")
                     Dim target = If(inBrackets, bracketed, plain)
                     If target.ContainsKey(category) Then c.Text = target(category)

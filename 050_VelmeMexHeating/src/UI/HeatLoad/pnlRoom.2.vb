@@ -128,7 +128,16 @@ Partial Public Class pnlRoom
     UpdateControls()
   End Sub
 
+  ''' <summary>
+  ''' The heat-load tab keeps this panel while the project is open, so the room is shown again in
+  ''' the project's units each time the panel is shown: they may have changed meanwhile.
+  ''' </summary>
+  Private Sub Me_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
+    If Visible AndAlso room IsNot Nothing Then UpdateControls()
+  End Sub
+
   Public Sub UpdateControls()
+    Localize()
     _Controls.CurrentUnits = project.Units.GetUnitDescriptions(False)
     _Controls.SetDatasource(room, "Room")
     _Controls.SetDatasource(project.HeatingSettings, "Settings")
