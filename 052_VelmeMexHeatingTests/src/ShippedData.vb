@@ -195,4 +195,21 @@ Imports VelmeMex.Piping.Elements
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Each family of the shipped pipe, duct and manifold libraries, which carry the plan kinds of
+    ''' pipe and manifold, has its library's category (the products panel reads it for the family's
+    ''' grids).
+    ''' </summary>
+    <TestMethod()> Public Sub PipeAndManifoldFamilies_HaveTheirLibrarysCategory()
+        Dim categories = {VelmeMex.Products.Categories.RigidPipes, VelmeMex.Products.Categories.FlexiblePipes, VelmeMex.Products.Categories.FlexibleDucts,
+                          VelmeMex.Products.Categories.ApartmentManifolds, VelmeMex.Products.Categories.BoilerRoomManifolds, VelmeMex.Products.Categories.CustomMadeManifolds}
+        For Each c In categories
+            Dim tables = VelmeMex.Products.Manager.Instance.GetCachedLibrary(c, VelmeMex.Libraries.LibraryType.VelmeMex).Tables
+            Assert.IsTrue(tables.Any, c.ToString)
+            For Each t In tables
+                Assert.AreEqual(c, VelmeMex.Products.Manager.Instance.GetModelTableCategory(t), t.Name)
+            Next
+        Next
+    End Sub
+
 End Class

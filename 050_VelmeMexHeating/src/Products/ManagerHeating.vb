@@ -223,6 +223,9 @@ Namespace Products
 					' KeyNotFoundException.
 					Dim dict As New Dictionary(Of TypeOfManifold, VelmeMex.Products.Categories) _
 					From {
+						{TypeOfManifold.ApartmentManifold, VelmeMex.Products.Categories.ApartmentManifolds},
+						{TypeOfManifold.BoilerRoomManifold, VelmeMex.Products.Categories.BoilerRoomManifolds},
+						{TypeOfManifold.CustomMadeManifold, VelmeMex.Products.Categories.CustomMadeManifolds},
 						{TypeOfManifold.Collector, VelmeMex.Products.Categories.Collector},
 						{TypeOfManifold.Manifold, VelmeMex.Products.Categories.Manifold},
 						{TypeOfManifold.Small_Diameter_Collector, VelmeMex.Products.Categories.Small_Diameter_Collector},
@@ -247,6 +250,9 @@ Namespace Products
 					' All pipe kinds share one table class, so the category comes from the table's
 					' tube type. A type missing from this map throws KeyNotFoundException.
 					Dim dict As New Dictionary(Of PipeTable.TubeType, VelmeMex.Products.Categories) From {
+						{PipeTable.TubeType.Rigid, VelmeMex.Products.Categories.RigidPipes},
+						{PipeTable.TubeType.Flexible, VelmeMex.Products.Categories.FlexiblePipes},
+						{PipeTable.TubeType.FlexibleAirDuct, VelmeMex.Products.Categories.FlexibleDucts},
 						{PipeTable.TubeType.PVC, VelmeMex.Products.Categories.PVC_Pipe},
 						{PipeTable.TubeType.PERT, VelmeMex.Products.Categories.PERT_Pipe},
 						{PipeTable.TubeType.PP_R, VelmeMex.Products.Categories.PP_R_Pipe},
