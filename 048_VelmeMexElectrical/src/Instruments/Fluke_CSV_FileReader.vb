@@ -175,7 +175,7 @@ Namespace Instruments
                     'COMMENT;
                     'LIMITS RANGE;1;mA;480;mA;LIMITS RCD range;6,00;mA;650,00;mA;LIMITS LOW;230,0;V;LIMITS HIGH;265,0;V;LIMITS LOW;47,5;Hz;LIMITS HIGH;51,5;Hz;
                     mb.GroupType = Electrical.Elements.Measurement.Types.RCD_trip_current
-                    mb.Measurements.Add(New Instruments.Measurement("I", GetValue(s, "RCD trip current;", "mA"), "mA"))
+                    mb.Measurements.Add(New Instruments.Measurement("I", GetValue(s, "°;", ";mA"), "mA"))
                     mb.Measurements.Add(New Instruments.Measurement("Idn", GetValue(s, "°;", "mA"), "mA"))
                     mb.Measurements.Add(New Instruments.Measurement("Uci", GetValue(s, "Fault Voltage;", "V"), "V"))
                 Case s.ToUpper.Contains("PHASE SEQUENCE;")

@@ -92,6 +92,15 @@ Namespace Tests
             CollectionAssert.AreEqual({"R=2.083", "Z=-38.5", "R=0.08", "T=11.2", "Ul-n=218.1"}, read)
         End Sub
 
+        ''' <summary>A Fluke RCD trip current line gives its trip current I, the reading the protocol takes.</summary>
+        <TestMethod()> Public Sub FlukeRcdTripCurrentLineGivesItsCurrent()
+            Dim file = IO.Path.GetTempFileName()
+            IO.File.WriteAllText(file, "RCD trip current;x 1;°;21;mA;;121;V;;")
+            Dim group = Instruments.Fluke_CSV_FileReader.GetMeasurements(file).MeasurementGroups.Single
+            IO.File.Delete(file)
+            Assert.AreEqual(21.0, group.Measurements.Single(Function(m) m.Symbol = "I").Value, 0.001)
+        End Sub
+
         ''' <summary>The readings of a loaded instrument file reach the circuit a group names.</summary>
         <TestMethod()> Public Sub LoadedReadingsReachTheCircuitTheyName()
             Dim project As New ElectricalProject("Job readings", ElectricalStandard.IEC60364, "")
