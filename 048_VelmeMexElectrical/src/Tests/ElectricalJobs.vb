@@ -189,6 +189,15 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>
+        ''' A medium-voltage board's cable dialogs list the library's medium-voltage type; the
+        ''' low-voltage lists do not offer it.
+        ''' </summary>
+        <TestMethod()> Public Sub MediumVoltageCableTypeIsListedForMediumVoltageOnly()
+            Assert.AreEqual("N2XSY 12/20 kV", String.Join(", ", Libraries.UI.frmSelectCableType.CableTypes(NodeTypeID.MediumVoltage)))
+            Assert.IsFalse(Libraries.UI.frmSelectCableType.CableTypes(NodeTypeID.LowVoltage).Any(Function(c) c.Designation = "N2XSY"))
+        End Sub
+
 
         ''' <summary>The distribution panel of the program's window, with the project's first board selected.</summary>
         Private Shared Function DistributionWithBoard(ByRef board As Pinakas) As UI.pnlDistribution
