@@ -20,6 +20,26 @@ Namespace Tests
             Assert.AreEqual("Maximum total voltage drop, lighting circuits", network.GetProperties()(0).DisplayName)
             Dim motor As New UI.pnlSettingsView.PropertySubset(New Load, {"MotorIStartToInRatio"})
             Assert.AreEqual("Starting current to rated current (Ist/In)", motor.GetProperties()(0).DisplayName)
+            ' The inverter's and battery's grids list their Name under the element's General category;
+            ' the Climate data page names the project's rows from Electrical.ElectricalProject.
+            For Each s As DataTypes.IHasResources In {New Inverter_Symbol, New Battery_Symbol}
+                Assert.IsTrue(Localization.ResourceFiles.LoadLocalizedObjectInfo(s.ResourceFile, "English").ContainsKey("Cat_General"), s.ResourceFile)
+            Next
+            Dim project As New ElectricalProject("Job strings", ElectricalStandard.HD384, "")
+            Dim climate As New UI.pnlSettingsView.PropertySubset(project, {"NationalStandard", "ClimateZone"})
+            Assert.AreEqual("National standard|Climate zone", String.Join("|", climate.GetProperties().Cast(Of ComponentModel.PropertyDescriptor).Select(Function(p) p.DisplayName)))
+            ' The materials settings page and the medium-voltage cable dialog read plain English.
+            Using materials As New UI.pnlElectricalMaterials(project)
+                Assert.AreEqual("In = 25 A may be selected", materials.CheckPermitted_25A_RCDCheck.Text)
+                Assert.AreEqual("Default MCB for new feeders", materials.GroupDefaultMCBforNewFeeders.Text)
+            End Using
+            Dim mv As New Pinakas(project.ElectricalSettings, "Incomer", Nothing, "MV1", NodeTypeID.MediumVoltage)
+            Using dialog As New UI.frmIEC60502_2_SelectCable(mv.IncomerCircuit.Cable, project.ElectricalSettings)
+                StringAssert.StartsWith(dialog.Text, "IEC 60502-2:2014, Cable selection ,")
+                Assert.AreEqual("Directly in the ground|In ducts in the ground|In air, on cable trays", String.Join("|", dialog.CbInstallationMethod.Items.Cast(Of Object)))
+                Assert.AreEqual("Ladder supports, horizontal", dialog.cbCableTraysSystem.Items(2).ToString)
+                Assert.AreEqual("Correction factors for cables in the ground", dialog.GroupInstallationMethod_D.Text)
+            End Using
         End Sub
     End Class
 End Namespace
