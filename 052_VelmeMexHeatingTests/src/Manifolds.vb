@@ -128,6 +128,30 @@ Imports vdObjects = VectorDraw.Professional.vdObjects
     End Sub
 
 
+    ''' <summary>
+    ''' A manifold feeding a radiator, then piped from a heat pump, hangs under the heat pump in the
+    ''' heating tree (the tree follows the heating routes' water), with its radiator under it.
+    ''' </summary>
+    <TestMethod()> Public Sub HeatPumpPipedToManifold_ManifoldUnderHeatPump()
+        TestInitialize()
+        Dim mnf As Manifold = AddManifold(New Point(3, 3))
+        Dim radiator = AddRadiator(6, 6)
+        ClickDoublePipeTool()
+        Click(mnf.GetFirstUnconnectedSecondaryPortsPairedPoint, Keys.None)
+        Click(radiator.GetUnconnectedDoublePipeConnectionPoint, Keys.None)
+        Dim hp As Heating.Elements.HeatPump = AddHeatPumpMono(New Point(0, 0))
+        ClickDoublePipeTool()
+        Click(hp.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).First, Keys.None)
+        Click(mnf.GetFirstUnconnectedPrimaryPortsPairedPoint, Keys.None)
+
+        prjh.HydronicTree.Construct(False)
+        Dim root = prjh.HydronicTree.RootNodes.Single
+        Assert.AreSame(hp, root.Payload.Element)
+        Assert.AreSame(mnf, root.SubNodes.Single.Payload.Element)
+        Assert.AreSame(radiator, root.SubNodes.Single.SubNodes.Single.Payload.Element)
+    End Sub
+
+
     <TestMethod()> Public Sub AddManifold_StartDoublePipeFromOutlet_LeaveUnconnected_CheckConnectedPoints()
         TestInitialize()
         Dim mnf As Manifold = AddManifold(8, 8)

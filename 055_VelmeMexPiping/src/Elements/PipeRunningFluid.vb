@@ -28,7 +28,6 @@ Public Enum PipeRunningFluid
    Exhaust_Air = 108
    Fluid = 109
    Gas = 110
-   Heating = 111
    Hot = 112
    Hot_Gas = 118
    H_IN = 119
@@ -46,6 +45,11 @@ Public Enum PipeRunningFluid
    Supply_Air = 134
    Unknown = 135
    Water = 139
+   ' The hydronic tree and the ports name the heating network's water Heating, the riser
+   ' diagram PressuredHotWater: the supply water the heating routes carry, so that the tree
+   ' finds a manifold's route from its heat generator.
+   Heating = HeatingWaterSupply
+   PressuredHotWater = HeatingWaterSupply
    ' An underfloor circuit names the water it gives back HotOutputReturn and the water it takes
    ' in HotInputSupply: the heating return and supply.
    HotOutputReturn = HeatingWaterReturn
@@ -62,9 +66,6 @@ Public Enum PipeRunningFluid
    Supply = HeatingWaterSupply
    [Return] = HeatingWaterReturn
    Warm = HeatingWaterSupply
-   ' The riser diagram names the heating network's water PressuredHotWater; the hydronic tree
-   ' and the ports name it Heating.
-   PressuredHotWater = Heating
    ' A fan coil unit names the air its plenum spigots take in AirReturn and give out AirSupply;
    ' a diffuser names its spigot's air after the port: a supply diffuser's spigot collects the
    ' supply air the duct brings, a return diffuser's spigot supplies the duct with return air.
