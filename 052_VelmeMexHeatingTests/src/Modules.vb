@@ -31,6 +31,20 @@ Public Class Modules
     End Using
   End Sub
 
+  ''' <summary>
+  ''' The general tab's report settings node edits the project's report settings (office, logo, footer).
+  ''' </summary>
+  <TestMethod()>
+  Public Sub GeneralTabEditsReportSettings()
+    Dim prjh As New HeatingProject("ReportSettings", "")
+    Using pnl As New UI.pnlHeatingGeneral(prjh)
+      Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+      tree.SelectedNode = tree.Nodes("ReportSettings")
+      pnl.Controls.Find("TextCompany", True).Single.Text = "Office of tests"
+      Assert.AreEqual("Office of tests", prjh.ReportSettings.Office)
+    End Using
+  End Sub
+
   <TestMethod()>
   Public Sub NewProjectWithDuctedFanCoils()
     Dim prjh As New HeatingProject("WithDuctedFanCoils", "")

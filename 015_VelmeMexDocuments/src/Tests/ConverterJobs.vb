@@ -222,5 +222,21 @@ Namespace Tests
         IO.File.Delete(file)
     End Sub
 
+    ''' <summary>A cover logo saved as a 16-bit-per-channel PNG is drawn on the cover.</summary>
+    <TestMethod()> Public Sub CoverTakesA16BitPngLogo()
+        Dim logo As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".png")
+        ' A 4 x 4 red image, 16 bits per channel.
+        IO.File.WriteAllBytes(logo, Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAQAAAAEEAIAAAB2A9VqAAAAE0lEQVQI12P8/58BK2BiYKCWBADGLwIGmJssjwAAAABJRU5ErkJggg=="))
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Sections.Insert(0, Cover.Default_(doc, "Title", imagePath:=logo))
+        doc.Add(New Paragraph("Text", doc.PlainStyle))
+        Dim file As String = WritePdf(doc)
+        Using pdf = PdfDocument.Open(file)
+            Assert.AreEqual(1, pdf.GetPage(1).GetImages().Count())
+        End Using
+        IO.File.Delete(file)
+        IO.File.Delete(logo)
+    End Sub
+
 End Class
 End Namespace

@@ -9,7 +9,7 @@ Imports VelmeMex.Libraries.WindowsForms
 Namespace UI
 ''' <summary>
 ''' The general tab of a heating project: a tree of the project's data and settings on the left
-''' (general data, engineers, units, climate, flats, hydronic settings with the piping systems,
+''' (general data, engineers, report settings, units, climate, flats, hydronic settings with the piping systems,
 ''' emitter and underfloor settings, the project's product tables and accessories), and the panel
 ''' of the selected node on the right. Panels are created when their node is first selected,
 ''' except the piping systems panel, which fills its part of the tree.
@@ -58,6 +58,7 @@ Partial Public Class pnlHeatingGeneral
         With ProjectTree.Nodes
             .Add(NewNode("ProjectData", L("Project general data", "Γενικά στοιχεία Εργου"), "ProjectData"))
             .Add(NewNode("Engineers", L("Project Engineers", "Μηχανικοί  Έργου"), "Engineers"))
+            .Add(NewNode("ReportSettings", L("Report settings", "Ρυθμίσεις εκτυπώσεων"), "ProjectData"))
             .Add(NewNode("Units", L("Units of measurement", "Μονάδες Mέτρησης"), "Units"))
             .Add(NewNode("ClimateData", L("Climate data", "Κλιματικά δεδομένα"), "ClimateData"))
             .Add(NewNode("Flats", L("Flats (properties)", "Διαμερίσματα (ιδιοκτησίες)"), "Flats"))
@@ -134,6 +135,8 @@ Partial Public Class pnlHeatingGeneral
                 panel = New Applications.WindowsForms.Projects.pnlProjectData(_Project)
             Case "Engineers"
                 panel = New pnlEngineers(pnlEngineers.PanelMode.Project, _Project.Engineers, "TabGeneral", False)
+            Case "ReportSettings"
+                panel = New VelmeMex.Reports.Win.pnlEditSettings(_Project.ReportSettings, VelmeMex.Reports.Win.pnlEditSettings.Modes.ProjectSettings, True)
             Case "Units"
                 panel = New Applications.WindowsForms.pnlUnits(_Project.Units, Name)
             Case "ClimateData"

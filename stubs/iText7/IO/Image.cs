@@ -18,13 +18,14 @@ namespace iText.IO.Image
         }
 
         /// <summary>
-        /// The image for PDFsharp. GIF and other formats PDFsharp does not read are first
-        /// converted to PNG with System.Drawing.
+        /// The image for PDFsharp. GIF, 16-bit-per-channel PNG and other formats PDFsharp does not
+        /// read are first converted to (8-bit) PNG with System.Drawing.
         /// </summary>
         internal XImage ToXImage()
         {
             if (image != null) return image;
-            bool pngOrJpeg = (Bytes.Length > 4 && Bytes[0] == 0x89 && Bytes[1] == 0x50) || (Bytes.Length > 2 && Bytes[0] == 0xFF && Bytes[1] == 0xD8);
+            // A PNG's bit depth is byte 24, in its IHDR chunk.
+            bool pngOrJpeg = (Bytes.Length > 24 && Bytes[0] == 0x89 && Bytes[1] == 0x50 && Bytes[24] <= 8) || (Bytes.Length > 2 && Bytes[0] == 0xFF && Bytes[1] == 0xD8);
             byte[] data = Bytes;
             if (!pngOrJpeg)
             {
