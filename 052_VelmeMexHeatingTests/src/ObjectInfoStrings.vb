@@ -24,4 +24,14 @@ Imports VelmeMex.Localization
             Assert.IsTrue(ResourceFiles.LoadLocalizedObjectInfo(file, "English").ContainsKey(CStr(cases(i + 1))), file)
         Next
     End Sub
+
+    <TestMethod()> Public Sub WeatherFilesLibrary_LocationsGridHasItsHeadings()
+        ' The weather-files library's locations grid reads its headings from its own strings file
+        ' (GridLocations_ and the column): none is blank or the unit alone.
+        Using pnl As New WeatherFiles.UI.pnlLibWeatherFiles
+            Dim grid = CType(pnl.Controls.Find("GridLocations", True).Single, Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim captions = grid.DisplayLayout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Where(Function(c) Not c.Hidden).Select(Function(c) c.Header.Caption).ToList
+            Assert.IsTrue(captions.Count > 5 AndAlso captions.All(Function(c) Text.RegularExpressions.Regex.Replace(c, "\[.*\]", "").Trim <> ""), String.Join(" | ", captions))
+        End Using
+    End Sub
 End Class
