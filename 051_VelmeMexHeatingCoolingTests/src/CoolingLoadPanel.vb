@@ -422,4 +422,30 @@ Public Class CoolingLoadPanel
         Assert.AreEqual(10.0, prjh.Rooms().Single.People.Single.Quantity, 0.001)
     End Sub
 
+    <TestMethod>
+    Public Sub RoomLoadGrids_EnglishCaptionsAndGroups()
+        ' Each grid of a room's loads shows its columns under captions, the People grid's under the
+        ' groups Activity, Number of people and Various, and the 24-hour grid each component's name
+        ' by the hours: no heading is blank or a member's name (guid, UnitEnum, GroupName, ...).
+        ClickWallTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickRoomTool()
+        Click(5, 5)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickHeatLoadRibbonTab()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim nodes = GetTreeNodesFlattened("CoolingLoadTree")
+        Dim columns As List(Of Infragistics.Win.UltraWinGrid.UltraGridColumn) = Nothing
+        For Each node In {"ExternalLoads", "Lighting", "Miscellaneous", "Ventilation", "Infiltration", "HeatGainsAndCoolingLoads", "People"}
+            SelectTreeNode("CoolingLoadTree", nodes.Single(Function(n) n.Name.EndsWith("#N_" & node)).Name)
+            columns = FocusedPanelTester.GetControls(Of Infragistics.Win.UltraWinGrid.UltraGrid).Single.DisplayLayout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Where(Function(c) Not c.Hidden).OrderBy(Function(c) c.Header.VisiblePosition).ToList
+            Dim captions = String.Join(" | ", columns.Select(Function(c) c.Header.Caption.Replace(vbCrLf, " ").Trim))
+            Assert.IsFalse(columns.Count < 3 OrElse captions.StartsWith("|") OrElse captions.Contains("|  |") OrElse captions.EndsWith("|") OrElse
+                           System.Text.RegularExpressions.Regex.IsMatch(captions, "[a-z][A-Z]|guid"), $"{node}: {captions}")
+            If node = "HeatGainsAndCoolingLoads" Then StringAssert.StartsWith(captions, "Month | Component | Unit | 01:00 | 02:00")
+        Next
+        CollectionAssert.AreEqual({"Activity", "Activity", "Activity", "Number of people", "Number of people", "Number of people", "Various", "Various"}, columns.Select(Function(c) c.Group?.Header.Caption).ToArray)
+    End Sub
+
 End Class

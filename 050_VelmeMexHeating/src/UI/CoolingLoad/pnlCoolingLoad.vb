@@ -119,7 +119,7 @@ Partial Public Class pnlCoolingLoad
             Case NodeType.RoomInfiltration
                 Return GetLoadsGrid("GridRoomInfiltration", room, room?.Infiltration, Function() New RoomAir(room, CoolingSettings.AirType.Infiltration))
             Case NodeType.HeatGainsAndCoolingLoads
-                If room IsNot Nothing Then Return GetLoadsGrid("GridRoomHeatGainsAndCoolingLoads", room, room.CoolingCalculationResults, Nothing)
+                If room IsNot Nothing Then Return GetLoadsGrid("GridRoomHeatGainsAndCoolingLoads", room, Cooling.HourlyComponentExtensions.ToResultRows(room.CoolingCalculationResults, _Project.Units.Unit_Power).ToList, Nothing)
             Case NodeType.NonAirConditionedSpaces
                 Dim list As New pnlRoomsList()
                 list.Initialize(_Project)
@@ -130,8 +130,26 @@ Partial Public Class pnlCoolingLoad
     End Function
 
     ''' <summary>
-    ''' A grid of one kind of load of a room. A newLoad function makes AddRow and SubtractRow
-    ''' available for the list.
+    ''' The columns each room-load grid shows, in order, by group (a group of key Nothing makes none).
+    ''' Their captions come from langres\Heating\pnlCoolingLoad: a column's under GridName_Column
+    ''' (with the unit of a value that has one), a group's under its key.
+    ''' </summary>
+    Private Shared ReadOnly LoadsGridGroups As New Dictionary(Of String, (Key As String, Columns As String())()) From {
+        {"GridSurfaces", {(Nothing, {"Label", "CoolingType", "AddedBy", "ElementTypeCodeAndDescription", "Area", "OrientationName", "WallColor", "ShadingCoefficient", "ShadingCoefficientGlassType", "ShadingCoefficientShadeName", "ExternalShadingName"})}},
+        {"GridRoomPeople", {("GridGroupActivity", {"ActivityName", "SensibleWattPerPerson", "LatentWattPerPerson"}), ("GridGroupNumberOfPeople", {"Quantity", "UnitEnum", "NoOfPeople"}), ("GridGroupVarious", {"RadiantFraction", "ScheduleName"})}},
+        {"GridRoomLighting", {("GridGroupLightingWatt", {"Name", "Quantity", "UnitEnum", "Watt"}), ("GridGroupVarious", {"RadiantFraction", "BallastFactor", "ScheduleName"})}},
+        {"GridRoomMiscellaneous", {("GridGroupMiscellaneousSensible", {"Name", "SensibleValue", "SensibleUnitEnum", "SensibleWatt", "RadiantFraction"}), ("GridGroupMiscellaneousLatent", {"LatentValue", "LatentUnitEnum", "LatentWatt"}), ("GridGroupVarious", {"ScheduleName"})}},
+        {"GridRoomVentilation", {("GridGroupAirFlow", {"Quantity", "UnitEnum", "AirFlowRate"}), ("GridGroupVarious", {"ScheduleName"})}},
+        {"GridRoomInfiltration", {("GridGroupAirFlow", {"Quantity", "UnitEnum", "AirFlowRate"}), ("GridGroupVarious", {"ScheduleName"})}},
+        {"GridRoomHeatGainsAndCoolingLoads", {(Nothing, {"Month", "Name", "Unit"}.Concat(Enumerable.Range(1, 24).Select(Function(h) $"H{h:00}")).ToArray)}}}
+
+    Private Shared ReadOnly LoadsGridFormats As New Dictionary(Of String, String) From {
+        {"Quantity", "N2"}, {"SensibleValue", "N2"}, {"LatentValue", "N2"}, {"BallastFactor", "N2"}, {"AirFlowRate", "N2"}, {"Area", "N2"},
+        {"ShadingCoefficient", "N2"}, {"RadiantFraction", "N1"}, {"Watt", "N0"}, {"SensibleWatt", "N0"}, {"LatentWatt", "N0"}}
+
+    ''' <summary>
+    ''' A grid of one kind of load of a room, of the columns and groups LoadsGridGroups gives it. A
+    ''' newLoad function makes AddRow and SubtractRow available for the list.
     ''' </summary>
     Private Function GetLoadsGrid(gridName As String, room As Room, list As IList, newLoad As Func(Of Object)) As Control
         If room Is Nothing OrElse list Is Nothing Then Return Nothing
@@ -139,14 +157,31 @@ Partial Public Class pnlCoolingLoad
         _LoadsList = list
         _NewLoad = newLoad
         Dim grid As New UltraGrid With {.Name = gridName, .Dock = DockStyle.Fill}
-        AddHandler grid.InitializeLayout, Sub(s, e)
-                                              e.Layout.Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
-                                              e.Layout.Override.SelectTypeRow = SelectType.Extended
-                                              e.Layout.AutoFitStyle = AutoFitStyle.ExtendLastColumn
-                                          End Sub
+        Dim groups = LoadsGridGroups(gridName)
+        Dim translations = Localization.ResourceFiles.GetTranslations("Heating\" & Name)
+        Dim strings As Dictionary(Of String, String) = Nothing
+        translations.TryGetValue(Application.Current.Language.ToLowerInvariant, strings)
+        Dim xGrid As New XGrid(grid, WindowsForms.Infragistics.Grids.GridMode.EditOnly, Application.Current.Language, translations, Name, groups.SelectMany(Function(g) g.Columns).ToArray)
+        xGrid.SetInitiateGridMethod(Sub(layout)
+                                        layout.Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
+                                        layout.Override.SelectTypeRow = SelectType.Extended
+                                        layout.Bands(0).ColHeaderLines = 3
+                                        For Each col In layout.Bands(0).Columns.Cast(Of UltraGridColumn).Where(Function(c) LoadsGridFormats.ContainsKey(c.Key))
+                                            col.Format = LoadsGridFormats(col.Key)
+                                        Next
+                                        WindowsForms.Infragistics.Grids.ClearGroups(layout)
+                                        For Each g In groups.Where(Function(x) x.Key IsNot Nothing)
+                                            WindowsForms.Infragistics.Grids.AddGroup(layout, g.Key, If(strings IsNot Nothing AndAlso strings.ContainsKey(g.Key), strings(g.Key), ""), g.Columns)
+                                        Next
+                                    End Sub)
         AddHandler grid.AfterSelectChange, Sub(s, e) EnableTools()
         AddHandler grid.AfterCellUpdate, Sub(s, e) AfterLoadsChanged()
-        grid.DataSource = list
+        xGrid.CurrentUnits = _Project.Units.GetUnitDescriptions(True)
+        xGrid.Datasource = list
+        ' The hours are captioned by their time, over the captions the strings give.
+        For Each col In grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Where(Function(c) c.Key Like "H##")
+            col.Header.Caption = $"{col.Key.Substring(1)}:00"
+        Next
         Return grid
     End Function
 
