@@ -28,6 +28,9 @@ Namespace Tests
             Dim project As New ElectricalProject("Job strings", ElectricalStandard.HD384, "")
             Dim climate As New UI.pnlSettingsView.PropertySubset(project, {"NationalStandard", "ClimateZone"})
             Assert.AreEqual("National standard|Climate zone", String.Join("|", climate.GetProperties().Cast(Of ComponentModel.PropertyDescriptor).Select(Function(p) p.DisplayName)))
+            ' Its standard, from the program's national_standards.lib, shows by its name.
+            Dim standard = climate.GetProperties()(0)
+            Assert.AreEqual("TOTEE 20701-1/2017 (Greece)", standard.Converter.ConvertToString(standard.GetValue(climate)))
             ' The materials settings page and the medium-voltage cable dialog read plain English.
             Using materials As New UI.pnlElectricalMaterials(project)
                 Assert.AreEqual("In = 25 A may be selected", materials.CheckPermitted_25A_RCDCheck.Text)

@@ -214,11 +214,22 @@ Namespace UI
                     Return _Inner.PropertyType
                 End Get
             End Property
+            ''' <summary>
+            ''' An object without a converter of its own (the location, the national standard) shows its name.
+            ''' </summary>
             Public Overrides ReadOnly Property Converter As TypeConverter
                 Get
+                    If _Inner.Converter.GetType Is GetType(TypeConverter) AndAlso _Inner.PropertyType.GetProperty("Name", GetType(String)) IsNot Nothing Then Return New NameConverter
                     Return _Inner.Converter
                 End Get
             End Property
+            Private Class NameConverter
+                Inherits TypeConverter
+                Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+                    If destinationType Is GetType(String) AndAlso value IsNot Nothing Then Return CStr(value.GetType.GetProperty("Name", GetType(String)).GetValue(value))
+                    Return MyBase.ConvertTo(context, culture, value, destinationType)
+                End Function
+            End Class
             Public Overrides Function CanResetValue(component As Object) As Boolean
                 Return False
             End Function
