@@ -107,6 +107,7 @@ Public MustInherit Class Equipment_Symbol
   End Property
 
   ''' <summary> The fill's transparency in percent (0 opaque, 100 clear), as the property grid edits AlphaBlending. </summary>
+  <Localization.Attributes.PropertyCategory("Layout")>
   Public Property Transparency As Double
     Get
       Return System.Math.Round((255 - AlphaBlending) * 100 / 255)
