@@ -43,6 +43,8 @@ Public MustInherit Class Equipment_Symbol
   Protected _Elevation As New TDouble(0.0, "h", "N2", Decimal.MinValue, Decimal.MaxValue, 0.1D, "", "", True, "Cat_Layout", SchemaInfo.PropType.Normal, False, "")
   Protected _Color As New TColor(Drawing.Color.LightGray, True, "", "", "Cat_Layout", SchemaInfo.PropType.Color, "")
   Protected _AlphaBlending As New TInteger(255, "", "N0", 0, 255, 1, "", "", True, "Cat_Layout", SchemaInfo.PropType.Normal, "")
+  ''' <summary> Transparency is read from AlphaBlending: this gives it the grid's category. </summary>
+  Protected _TransparencySchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "N0", 0D, 100D, 10D, Category:="Cat_Layout")
   Protected _Room As New ObjectReference
   Protected _AnchorPoints As New List(Of aPoint)
   Protected _ElementBoundingBox As New Box 'Contains only symbol bounding box
@@ -107,7 +109,6 @@ Public MustInherit Class Equipment_Symbol
   End Property
 
   ''' <summary> The fill's transparency in percent (0 opaque, 100 clear), as the property grid edits AlphaBlending. </summary>
-  <Localization.Attributes.PropertyCategory("Layout")>
   Public Property Transparency As Double
     Get
       Return System.Math.Round((255 - AlphaBlending) * 100 / 255)

@@ -91,8 +91,13 @@ Namespace Tests
 
         <TestMethod()> Public Sub PVInverterToolPlacesAnInverter()
             Dim before = PlanProject.GetBuildingInverterSymbols.Count
-            ClickToolAt("PV_InverterTool", New Point(3, 3, 0))
+            Dim tool = ClickToolAt("PV_InverterTool", New Point(3, 3, 0))
             Assert.AreEqual(before + 1, PlanProject.GetBuildingInverterSymbols.Count)
+            ' Its grid lists the transparency under Layout, with its colour.
+            Dim pg As New VelmeMex.WindowsForms.XPropertyGrid("English")
+            tool.InitializePropertyGrid(pg, New List(Of Architectural.Elements.Element) From {PlanProject.GetBuildingInverterSymbols.Last})
+            pg.Source = PlanProject.GetBuildingInverterSymbols.Last
+            Assert.AreEqual("Cat_Layout", pg.Properties("Transparency").Category)
         End Sub
 
         <TestMethod()> Public Sub SolarPageKeepsItsNamedPropertiesWhenRefreshed()
