@@ -24,4 +24,55 @@ Imports VelmeMex.Localization
             Assert.IsTrue(ResourceFiles.LoadLocalizedObjectInfo(file, "English").ContainsKey(CStr(cases(i + 1))), file)
         Next
     End Sub
+
+    ''' <summary>
+    ''' The heating grids (a room, a pipe, the riser diagram settings, the heating product
+    ''' families) show every row and category by an English name: no row is left without a
+    ''' name or named by its path, and no category shows its Cat_ key.
+    ''' </summary>
+    <TestMethod()> Public Sub HeatingGrids_NameEveryRowAndCategory()
+        Abbreviations.TestInitialize()
+        Architectural.Tests.Abbreviations.ClickRoomTool()
+        Click(New Geometry.Point(-6, 0, 0, -1, -1), New Geometry.Point(-1, 0, 0, -1, -1), New Geometry.Point(-1, 5, 0, -1, -1), New Geometry.Point(-6, 5, 0, -1, -1), New Geometry.Point(-6, 0, 0, -1, -1))
+        Dim room = prjh.GetRoom(Architectural.Tests.Abbreviations.bld.Rooms.Last)
+        Dim m = AddManifold(0, 0)
+        Dim rad = AddRadiator(3, 4)
+        ClickDoublePipeTool()
+        Click(m.GetFirstUnconnectedSecondaryPortsPairedPoint, Keys.None)
+        Click(rad.GetUnconnectedDoublePipeConnectionPoint, Keys.None)
+        Dim pipe = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().First
+
+        Dim unnamed As New List(Of String)
+        For Each obj As Object In {room, pipe}
+            Dim pg As New WindowsForms.XPropertyGrid("English")
+            pnl.ExtraTools.InitiatePropertyGrid(pg, New List(Of Object) From {obj})
+            pg.Source = obj
+            unnamed.AddRange(UnnamedRows(pg.Properties, CType(obj, DataTypes.IHasResources)))
+        Next
+        Dim riser As New VelmeMex.Piping.UI.pnlRiser(prjh)
+        unnamed.AddRange(UnnamedRows(VelmeMex.Tests.ControlTester.GetAllChildControlsFlattened(riser).OfType(Of WindowsForms.PropertiesGrid).First.Properties, prjh.RiserSettings))
+        For Each table As VelmeMex.Products.ModelTable In {New Products.RadiatorTable(), New Products.FCUTable() With {.FCUType = Products.FCUVersion.RecessMounting, .HasPlenumBox = True}, New VelmeMex.Piping.Products.PumpTable(),
+                                                          New Products.HeatBoilerTable(), New VelmeMex.CrossDomain.Products.GasBoilerTable(), New Products.HeatPumpTable()}
+            Dim pg As New WindowsForms.XPropertyGrid("English")
+            pg.Initialize(table.TableVisibleProperties, True, True)
+            pg.Source = table
+            unnamed.AddRange(UnnamedRows(pg.Properties, table))
+        Next
+        Assert.IsFalse(unnamed.Any, String.Join(", ", unnamed))
+    End Sub
+
+    ''' <summary>
+    ''' The rows of a grid whose name is missing or is their path while the strings file holds
+    ''' no such name, and the categories that show no caption or their Cat_ key.
+    ''' </summary>
+    Private Shared Function UnnamedRows(rows As IEnumerable(Of WindowsForms.PropertiesGrid.PropData), owner As DataTypes.IHasResources) As IEnumerable(Of String)
+        Dim strings = ResourceFiles.LoadLocalizedObjectInfo(owner.ResourceFile, "English")
+        Dim result As New List(Of String)
+        For Each row In rows
+            If row.Name = "" OrElse (row.Name = row.Path AndAlso Not strings.ContainsKey(row.Path) AndAlso Not strings.ContainsKey("Name_" & row.Path)) Then result.Add($"{owner.GetType.Name}.{row.Path}")
+            If row.Category <> "" AndAlso (row.CategoryCaption = "" OrElse row.CategoryCaption.StartsWith("Cat_")) Then result.Add($"{owner.GetType.Name}:{row.Category}")
+            If row.SubProperties.Any Then result.AddRange(UnnamedRows(row.SubProperties, owner).Select(Function(r) $"{row.Path}/{r}"))
+        Next
+        Return result.Distinct
+    End Function
 End Class
