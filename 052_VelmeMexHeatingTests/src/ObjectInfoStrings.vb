@@ -52,7 +52,9 @@ Imports VelmeMex.Localization
         Dim riser As New VelmeMex.Piping.UI.pnlRiser(prjh)
         unnamed.AddRange(UnnamedRows(VelmeMex.Tests.ControlTester.GetAllChildControlsFlattened(riser).OfType(Of WindowsForms.PropertiesGrid).First.Properties, prjh.RiserSettings))
         For Each table As VelmeMex.Products.ModelTable In {New Products.RadiatorTable(), New Products.FCUTable() With {.FCUType = Products.FCUVersion.RecessMounting, .HasPlenumBox = True}, New VelmeMex.Piping.Products.PumpTable(),
-                                                          New Products.HeatBoilerTable(), New VelmeMex.CrossDomain.Products.GasBoilerTable(), New Products.HeatPumpTable()}
+                                                          New Products.HeatBoilerTable(), New VelmeMex.CrossDomain.Products.GasBoilerTable(), New Products.HeatPumpTable(),
+                                                          New VelmeMex.CrossDomain.Products.DHWBoilerTable(), New VelmeMex.CrossDomain.Products.BufferTankTable(), New VelmeMex.Piping.Products.PipeAccessoryTable(),
+                                                          New Products.UFHPlateTable(), New Products.HRVTable(), New Products.DXAirConditionerSplitSystemTable(), New Products.AirDiffuserTable()}
             Dim pg As New WindowsForms.XPropertyGrid("English")
             pg.Initialize(table.TableVisibleProperties, True, True)
             pg.Source = table
