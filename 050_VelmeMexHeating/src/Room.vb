@@ -1186,11 +1186,7 @@ Public Class Room
             ' A room whose flat is not in the project's list shows "!!!" instead of a system
             ' number.
             If f Is Nothing Then Return "!!!"
-            ' The system's name comes from the strings file under "ZoneSystem.<member>"; without
-            ' one, the member name is shown.
-            Dim systemName As String = Nothing
-            Localization.ResourceFiles.LoadLocalizedObjectInfo(ResourceFile, Applications.Application.Current.Language).TryGetValue("ZoneSystem." & f.SystemNo.ToString, systemName)
-            Return If(systemName, f.SystemNo.ToString)
+            Return If(f Is Nothing, Nothing, f.SystemNo.ToString)
         End Get
     End Property
 
