@@ -192,7 +192,7 @@ namespace Infragistics.Win.UltraWinTree
         public string Key { get { return Column?.Key; } }
         object _value;
         public object Value { get { return _value; } set { var old = _value; _value = value; Node.Control?.CellValueSet(this, old); } }
-        public string Text { get { var v = _value; if (v == null) return ""; int i = -1; var vl = ValueList ?? Column.ValueList; if (vl != null) return vl.GetText(v, ref i); if (v is IFormattable f && !string.IsNullOrEmpty(Column.Format)) return f.ToString(Column.Format, Column.FormatProvider); return v.ToString(); } }
+        public string Text { get { var v = _value; if (v == null) return ""; int i = -1; var vl = ValueList ?? Column.ValueList ?? (EditorComponentResolved as UltraWinEditors.UltraComboEditor)?.ValueList; if (vl != null) return vl.GetText(v, ref i); if (v is IFormattable f && !string.IsNullOrEmpty(Column.Format)) return f.ToString(Column.Format, Column.FormatProvider); return v.ToString(); } }
         public Appearance Appearance { get; set; } = new Appearance();
         public Appearance ActiveAppearance { get; set; } = new Appearance();
         public AllowCellEdit AllowEdit { get; set; }
