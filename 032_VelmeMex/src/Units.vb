@@ -342,6 +342,12 @@ Public Class Units
 						Case CInt(Categories.AirFlowRate)
 							Return CInt(AirFlowRate.m3_per_hour)
 
+						Case CInt(Categories.AirFrictionLoss)
+							Return CInt(Units.AirFrictionLoss.Pa_per_m)
+
+						Case CInt(Categories.AirPressureDrop)
+							Return CInt(Units.AirPressureDrop.Pa)
+
 						Case CInt(Categories.Area)
 							Return CInt(Area.m2)
 
@@ -541,6 +547,12 @@ Public Class Units
 
 						Case CInt(Categories.AirFlowRate)
 							Return CInt(AirFlowRate.CFM)
+
+						Case CInt(Categories.AirFrictionLoss)
+							Return CInt(Units.AirFrictionLoss.Pa_per_m)
+
+						Case CInt(Categories.AirPressureDrop)
+							Return CInt(Units.AirPressureDrop.Pa)
 
 						Case CInt(Categories.AirAbsoluteHumidity)
 							Return CInt(Units.AirAbsoluteHumidity.g_per_kg)
@@ -1062,7 +1074,7 @@ Public Class Units
 				Case HeatTransfer.Btu_per_h_C
 					baseValue = nValue * 0.2931
 				Case HeatTransfer.Btu_per_h_F
-					baseValue = nValue * 5.678
+					baseValue = nValue * 0.5275
 			End Select
 			Select Case ToUnit
 				Case HeatTransfer.watt_per_K
@@ -1072,7 +1084,7 @@ Public Class Units
 				Case HeatTransfer.Btu_per_h_C
 					result = baseValue / 0.2931
 				Case HeatTransfer.Btu_per_h_F
-					result = baseValue / 5.678
+					result = baseValue / 0.5275
 			End Select
 			Return result
 		End Function

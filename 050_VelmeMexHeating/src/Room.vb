@@ -1087,7 +1087,7 @@ Public Class Room
     Private Function Phi_V_I() As Decimal
         ' The rounded Η,V,i from H_v_i is multiplied by Δθ and rounded to a whole number.
         ' Example: 10.2 · 25 = 255.
-        Dim qfm As Decimal = TSystem.Double.Round(CDbl(Me.H_v_i) * (Me.Thita_I - Me.Heating.THITA_e), 0)
+        Dim qfm As Decimal = TSystem.Double.Round(CDbl(Me.H_v_i) * Me.Units.Convert(Me.Thita_I - Me.Heating.THITA_e, 2301), 0)
         Return qfm
     End Function
 

@@ -61,6 +61,15 @@ Public Class UnitsTests
     End Sub
 
     <TestMethod()>
+    Public Sub AirFrictionLossKeepsPaPerMAcrossUnitSystems()
+        Dim u As New Units With {.UnitSystem = 1}
+        Assert.AreEqual(CInt(Units.AirFrictionLoss.Pa_per_m), u.Unit_AirFrictionLoss)
+        u.UnitSystem = 0
+        Assert.AreEqual(CInt(Units.AirFrictionLoss.Pa_per_m), u.Unit_AirFrictionLoss)
+        Assert.AreEqual(CInt(Units.AirPressureDrop.Pa), u.Unit_AirPressureDrop)
+    End Sub
+
+    <TestMethod()>
     Public Sub UnitSettingsAreSavedAndLoaded()
         Applications.Application.SetInstance(New TestApplication())
         Dim settings As UnitSettings = UnitSettings.Load()

@@ -63,6 +63,26 @@ Public Class SimpleScenarios
 
     End Sub
 
+    <TestMethod()> Public Sub VentilationLossInImperialUnits()
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+        Dim r As Room = prjh.Rooms.Single()
+        Call r.CalculateHeatLoad()
+        Dim hvi As Double = r.Hvi, phivi As Double = r.PhiVI
+
+        ' 1 Btu/(h·°F) is 0.5275 W/K and 1 W is 3.412 Btu/h.
+        prjh.Units.UnitSystem = 1
+        Try
+            Call r.CalculateHeatLoad()
+            Assert.AreEqual(hvi / 0.5275, r.Hvi, 0.1)
+            Assert.AreEqual(phivi * 3.412, r.PhiVI, 3.5)
+        Finally
+            prjh.Units.UnitSystem = 0
+        End Try
+
+    End Sub
+
     <TestMethod()> Public Sub OneWall()
 
         Call Architectural.Tests.Abbreviations.ClickWallTool()
