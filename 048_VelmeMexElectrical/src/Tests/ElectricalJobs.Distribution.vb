@@ -116,5 +116,23 @@ Namespace Tests
             End Using
             Assert.AreEqual(0.45, circuit.Measurement.Zs, 0.0001)
         End Sub
+
+        ''' <summary>The inspection protocol shows the readings of the circuit made active under a board.</summary>
+        <TestMethod()> Public Sub InspectionProtocolShowsTheActiveCircuitsReadings()
+            Dim project As New ElectricalProject("Job readings shown", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Measurement.Zs = 0.52
+            Using frm As New Form, panel As New Installations.UI.pnlInspectionProtocol(project) With {.Dock = DockStyle.Fill}
+                frm.Controls.Add(panel)
+                frm.Show()
+                panel.MyTree.SelectedNode = panel.MyTree.Nodes.Find($"P:{board.guid}", True).Single
+                Dim circuits = DirectCast(panel.Controls.Find("GridCircuits", True).Single, Infragistics.Win.UltraWinGrid.UltraGrid)
+                circuits.ActiveRow = circuits.Rows.Single(Function(r) r.ListObject Is circuit)
+                Assert.IsTrue(panel.GridMeasurements.Visible)
+                Assert.AreEqual(0.52, CDbl(panel.GridMeasurements.Rows(0).Cells("Zs").Value), 0.0001)
+            End Using
+        End Sub
     End Class
 End Namespace

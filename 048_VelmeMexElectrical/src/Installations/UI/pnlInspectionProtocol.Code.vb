@@ -25,6 +25,11 @@ Namespace Installations.UI
 
         Public Sub New(project As ElectricalProject)
             InitializeComponent()
+            ' The active circuit's readings show under the circuits grid, which covers the tab that holds them.
+            GridMeasurements.Dock = DockStyle.Bottom
+            GridMeasurements.Height = 120
+            GridMeasurements.Visible = False
+            SplitContainer3.Panel1.Controls.Add(GridMeasurements)
             _Project = project
             _Controls = New XControlList(Me, String.Format("ElectricalInstallations\{0}", Me.Name), False)
             _Controls.Localize(Application.Current.Language)
@@ -68,6 +73,7 @@ Namespace Installations.UI
                 GridCircuits.BringToFront()
             End If
             GridMeasurements.DataSource = Nothing
+            GridMeasurements.Visible = ActivePinakas IsNot Nothing
             RaiseEvent SetHistoryCheckPoint()
         End Sub
 
@@ -96,18 +102,19 @@ Namespace Installations.UI
 
         ''' <summary>
         ''' The columns the panel's strings name ("GridCircuits_" and the column's key) show under
-        ''' that name, the circuit's other members are hidden; a circuit's Measurement cell is the
-        ''' button that reads its readings from a file.
+        ''' that name, the circuit's other members are hidden; an unbound MeasurementFile column is
+        ''' the button, captioned from the strings, that reads a circuit's readings from a file.
         ''' </summary>
         Private Sub GridCircuits_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles GridCircuits.InitializeLayout
             Dim strings As Dictionary(Of String, String) = Nothing
             _Controls.Translations.TryGetValue(Application.Current.Language.ToLowerInvariant, strings)
+            If Not e.Layout.Bands(0).Columns.Exists("MeasurementFile") Then e.Layout.Bands(0).Columns.Add("MeasurementFile").Style = ColumnStyle.Button
             For Each col As UltraGridColumn In e.Layout.Bands(0).Columns
                 Dim key = "GridCircuits_" & col.Key
                 col.Hidden = strings Is Nothing OrElse Not strings.ContainsKey(key)
                 If Not col.Hidden Then col.Header.Caption = strings(key)
             Next
-            If e.Layout.Bands(0).Columns.Exists("Measurement") Then e.Layout.Bands(0).Columns("Measurement").Style = ColumnStyle.Button
+            If Not e.Layout.Bands(0).Columns("MeasurementFile").Hidden Then e.Layout.Bands(0).Columns("MeasurementFile").DefaultCellValue = strings("MeasurementFileButton")
         End Sub
 
         ''' <summary>The cell button of a circuit reads its measurements from an instrument file.</summary>
