@@ -36,9 +36,10 @@ Imports VelmeMex.Localization
     End Sub
 
     ''' <summary>
-    ''' The heating grids (a room, a pipe, the riser diagram settings, the heating product
-    ''' families) show every row and category by an English name: no row is left without a
-    ''' name or named by its path, and no category shows its Cat_ key.
+    ''' The heating grids (a room, a pipe, the radiator, DHW cylinder, boiler, heat pump and buffer
+    ''' tank placed, the riser diagram settings, the heating product families) show every row,
+    ''' category (and, for the placed elements, enum item) by an English name: no row is left without a name or named by its
+    ''' path, and no category shows its Cat_ key.
     ''' </summary>
     <TestMethod()> Public Sub HeatingGrids_NameEveryRowAndCategory()
         Abbreviations.TestInitialize()
@@ -51,13 +52,16 @@ Imports VelmeMex.Localization
         Click(m.GetFirstUnconnectedSecondaryPortsPairedPoint, Keys.None)
         Click(rad.GetUnconnectedDoublePipeConnectionPoint, Keys.None)
         Dim pipe = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().First
+        Architectural.Tests.Abbreviations.ClickTool("DHWBoiler")
+        Click(New Geometry.Point(-2, 1, 0, -1, -1), Keys.None)
+        Dim dhw = Architectural.Tests.Abbreviations.bld.Elements.Last
 
         Dim unnamed As New List(Of String)
-        For Each obj As Object In {room, pipe}
+        For Each obj As Object In {room, pipe, rad, dhw, AddWallhungBoiler(-5, 1), AddHeatPumpMono(New Geometry.Point(-4, 1, 0, -1, -1)), AddBufferTank(-3, 4)}
             Dim pg As New WindowsForms.XPropertyGrid("English")
             pnl.ExtraTools.InitiatePropertyGrid(pg, New List(Of Object) From {obj})
             pg.Source = obj
-            unnamed.AddRange(UnnamedRows(pg.Properties, CType(obj, DataTypes.IHasResources)))
+            unnamed.AddRange(UnnamedRows(pg.Properties, CType(obj, DataTypes.IHasResources), obj IsNot room AndAlso obj IsNot pipe))
         Next
         Dim riser As New VelmeMex.Piping.UI.pnlRiser(prjh)
         unnamed.AddRange(UnnamedRows(VelmeMex.Tests.ControlTester.GetAllChildControlsFlattened(riser).OfType(Of WindowsForms.PropertiesGrid).First.Properties, prjh.RiserSettings))
@@ -75,15 +79,17 @@ Imports VelmeMex.Localization
 
     ''' <summary>
     ''' The rows of a grid whose name is missing or is their path while the strings file holds
-    ''' no such name, and the categories that show no caption or their Cat_ key.
+    ''' no such name, the categories that show no caption or their Cat_ key, and (items) the enum
+    ''' items the strings file does not name.
     ''' </summary>
-    Private Shared Function UnnamedRows(rows As IEnumerable(Of WindowsForms.PropertiesGrid.PropData), owner As DataTypes.IHasResources) As IEnumerable(Of String)
+    Private Shared Function UnnamedRows(rows As IEnumerable(Of WindowsForms.PropertiesGrid.PropData), owner As DataTypes.IHasResources, Optional items As Boolean = False) As IEnumerable(Of String)
         Dim strings = ResourceFiles.LoadLocalizedObjectInfo(owner.ResourceFile, "English")
         Dim result As New List(Of String)
         For Each row In rows
             If row.Name = "" OrElse (row.Name = row.Path AndAlso Not strings.ContainsKey(row.Path) AndAlso Not strings.ContainsKey("Name_" & row.Path)) Then result.Add($"{owner.GetType.Name}.{row.Path}")
+            If items AndAlso row.ComboBoxItems.Any(Function(c) TypeOf c.Item Is [Enum] AndAlso Not strings.ContainsKey($"{c.Item.GetType.Name}.{c.Item}")) Then result.Add($"{owner.GetType.Name}.{row.Path} items")
             If row.Category <> "" AndAlso (row.CategoryCaption = "" OrElse row.CategoryCaption.StartsWith("Cat_")) Then result.Add($"{owner.GetType.Name}:{row.Category}")
-            If row.SubProperties.Any Then result.AddRange(UnnamedRows(row.SubProperties, owner).Select(Function(r) $"{row.Path}/{r}"))
+            If row.SubProperties.Any Then result.AddRange(UnnamedRows(row.SubProperties, owner, items).Select(Function(r) $"{row.Path}/{r}"))
         Next
         Return result.Distinct
     End Function
