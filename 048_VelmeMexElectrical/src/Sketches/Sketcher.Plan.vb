@@ -135,9 +135,11 @@ Namespace Sketches
 #Region " Legends and stamp "
         ''' <summary>
         ''' The electrical legend of a floor: its title and, one row each, the boards of the
-        ''' project whose symbols are on the floor, under the legend's top-left corner.
+        ''' project whose symbols are on the floor, under the legend's top-left corner. None while
+        ''' the floor's Show legend is off, as the floor's stamp follows its Show stamp.
         ''' </summary>
         Public Shared Function Get_ElectricalLegendSketch(d As vdDocument, fl As Architectural.Elements.FloorLegend, selected As Boolean, sketchType As Sketcher2D.SketchType) As Sketch
+            If Not fl.Floor.LegendVisible Then Return Nothing
             Dim color As Color = Sketcher2D.GetProperPenColor2D(selected, sketchType)
             Dim figs As New List(Of vdFigure)
             Dim h As Double = 0.15 * If(fl.Scale > 0, fl.Scale, 1)

@@ -57,6 +57,18 @@ Namespace Tests
             Assert.AreEqual(s.LibSymbol.Watt, s.Power)
         End Sub
 
+        ''' <summary>A placed symbol resketches its floor's legend: drawn only while the floor shows it.</summary>
+        <TestMethod()> Public Sub FloorLegendIsDrawnOnlyWhileItsFloorShowsIt()
+            Dim floor = PlanProject.Building.ActiveFloor
+            For Each show In {False, True}
+                floor.LegendVisible = show
+                ClickToolAt("SocketsTool", New Point(4, 4, 0))
+                Dim pnl = CType(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
+                Assert.AreEqual(show, pnl.ActiveFloorSketch.Sketches.Where(Function(sk) sk.Element Is floor.Legend).SelectMany(Function(sk) sk.Figures).Any())
+            Next
+            floor.LegendVisible = False
+        End Sub
+
         <TestMethod()> Public Sub CableToolsetOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))

@@ -315,6 +315,21 @@ Namespace Tests
             Assert.IsTrue(CType(dist.ActiveInterface, UI.pnlNodeData).ToolSet.GetTool("AddMaterial").Enabled)
         End Sub
 
+        ''' <summary>Tab out of a board's Code box passes by the PV string's radios, which have no board to write to.</summary>
+        <TestMethod()> Public Sub TabOutOfTheBoardsCodeBox()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            Using host As New Form
+                Dim nodeData As New UI.pnlNodeData(dist)
+                host.Controls.Add(nodeData)
+                host.Show()
+                nodeData.UpdateControls()
+                nodeData.TextBox1.Select()
+                host.SelectNextControl(nodeData.TextBox1, True, True, True, True)
+                Assert.IsNotInstanceOfType(host.ActiveControl, GetType(RadioButton))
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub InspectionProtocolOpensWithItsMeasurementForm()
             Dim panel = VelmeMex.Tests.TestBed.Current.mainForm.SetPanel(GetType(Installations.UI.pnlInspectionProtocol).Name).Result
             Assert.IsInstanceOfType(panel, GetType(Installations.UI.pnlInspectionProtocol))

@@ -225,6 +225,7 @@ Partial Public Class pnlNodeData
             GroupUPS.Visible = ActiveUPS IsNot Nothing
 
             GroupPVString.Visible = ActivePVString IsNot Nothing
+            GroupPVStringPVModule.Visible = ActivePVString IsNot Nothing
 
             Label42.Text = L("The selected inverter is not Hybrid and cannot operates with batteries." &
                                       vbCrLf &
