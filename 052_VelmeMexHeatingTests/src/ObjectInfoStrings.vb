@@ -13,12 +13,14 @@ Imports VelmeMex.Localization
     End Sub
 
     <TestMethod()> Public Sub PropertyGridObjects_HaveTheirRowNames()
+        Dim outline As New Geometry.Polyline({New Geometry.Point(0, 0, 0), New Geometry.Point(4, 0, 0), New Geometry.Point(4, 4, 0)})
         Dim cases As Object() = {
             New Architectural.Elements.Wall(), "SurfaceBU", prjh.Building.ActiveFloor, "FloorPlanDescription",
             New Elements.SymbolsLegend(), "Title", New Elements.FanCoilUnit(), "Sigma_H",
             New VelmeMex.Piping.Elements.Manifold(), "IsSplitterElement", New VelmeMex.Piping.Elements.Pump(), "HP1",
             prjh.HydronicTreeSettings, "Cat_FlatRootNode", prjh.Building.ConstructionTypes(0), "WALL_CN",
-            prjh.Building.OpeningTypes(0), "Pane_Frame_psi"}
+            prjh.Building.OpeningTypes(0), "Pane_Frame_psi", New Architectural.Elements.Symbol(), "InsertionPointX",
+            New Architectural.Elements.Annotation(), "TextAlignments.TopLeft", New Architectural.Elements.Roof("", "", "R", Nothing, {}, outline, 0, outline, 30, Nothing, Nothing), "Cat_Analysis"}
         For i = 0 To cases.Length - 1 Step 2
             Dim file = CType(cases(i), DataTypes.IHasResources).ResourceFile
             Assert.IsTrue(ResourceFiles.LoadLocalizedObjectInfo(file, "English").ContainsKey(CStr(cases(i + 1))), file)

@@ -11,7 +11,7 @@ Namespace Tests
             ' name its ResourceFile gives; the settings pages and the motor dialog under the type's.
             Dim rows As New Dictionary(Of String, DataTypes.IHasResources) From {
                 {"ConnectionHeight", New eSymbol}, {"CableLength", New CableLine}, {"ModelFamily", New Inverter_Symbol}, {"Capacity", New Battery_Symbol},
-                {"kWp", New PVArray_Symbol}, {"XAxisAngle", New PVStringFloorPlan}, {"RatedPower", New NetMeteringPackage}, {"V1", New Products.TransformerTable}}
+                {"kWp", New PVArray_Symbol}, {"XAxisAngle", New PVStringFloorPlan}, {"RatedPower", New NetMeteringPackage}, {"V1", New Products.TransformerTable}, {"Ump", New PVString}}
             For Each r In rows
                 Dim strings = Localization.ResourceFiles.LoadLocalizedObjectInfo(r.Value.ResourceFile, "English")
                 Assert.IsTrue(strings.ContainsKey("Name_" & r.Key) AndAlso strings.Keys.Any(Function(k) k.StartsWith("Cat_")), r.Value.ResourceFile)
@@ -42,6 +42,25 @@ Namespace Tests
                 Assert.AreEqual("Directly in the ground|In ducts in the ground|In air, on cable trays", String.Join("|", dialog.CbInstallationMethod.Items.Cast(Of Object)))
                 Assert.AreEqual("Ladder supports, horizontal", dialog.cbCableTraysSystem.Items(2).ToString)
                 Assert.AreEqual("Correction factors for cables in the ground", dialog.GroupInstallationMethod_D.Text)
+            End Using
+            Using dialog As New UI.frmHD384SelectCable(New Pinakas(project.ElectricalSettings, "Board", Nothing, "B1", NodeTypeID.LowVoltage).IncomerCircuit.Cable, project.ElectricalSettings)
+                StringAssert.StartsWith(dialog.Text, "HD 384, Cable selection ,")
+                Assert.AreEqual("Bunched in air, on a surface or enclosed", dialog.cbAirArrangement.Items(0).ToString)
+            End Using
+            ' The symbol's grid names its load categories and heads every row; the cables library shows its items by their strings.
+            Dim pg As New VelmeMex.WindowsForms.XPropertyGrid("English")
+            Dim symbol As New eSymbol
+            ClickToolAt("SocketsTool", Nothing).InitializePropertyGrid(pg, New List(Of Architectural.Elements.Element) From {symbol})
+            pg.Source = symbol
+            Assert.AreEqual("All categories|Lighting and devices|Machinery", String.Join("|", pg.Properties("LoadCategory").ComboBoxItems))
+            Assert.IsFalse(pg.Properties.Any(Function(p) p.CategoryCaption = ""))
+            Using cables As New Libraries.UI.pnlLibCables, f As New Form
+                f.Controls.Add(cables) : f.Show()
+                For Each n In {cables.MyTree.Nodes(0), cables.MyTree.Nodes(0).Nodes(0), cables.MyTree.Nodes(0).Nodes(0).Nodes(0)}
+                    cables.MyTree.SelectedNode = n
+                    Dim strings = UI.pnlSettingsView.PropertySubset.ObjectInfo(n.Tag)
+                    Assert.IsTrue(ComponentModel.TypeDescriptor.GetProperties(cables.Grid.SelectedObject).Cast(Of ComponentModel.PropertyDescriptor).All(Function(p) strings.ContainsValue(p.DisplayName)), n.Text)
+                Next
             End Using
         End Sub
     End Class

@@ -276,6 +276,10 @@ Namespace Tools
             Else
                 pg.Initialize({"Elevation", "Scale", "Rotation", "Color", "ShowTag", "TagHeight"}, True)
             End If
+            ' The rows the symbol gives no category go under those of its neighbours.
+            For Each row In New Dictionary(Of String, String) From {{"Room", "Cat_Geometry"}, {"InsertionPoint", "Cat_Geometry"}, {"Pinakas", "Cat_Electrical"}, {"ShowTag", "Cat_SymbolTag"}, {"Tag", "Cat_SymbolTag"}}
+                If pg.Properties.ContainsKey(row.Key) Then pg.Properties(row.Key).Category = row.Value
+            Next
         End Sub
 
         Public Sub PrefilterCommand(cmd As Command) Implements Architectural.Tools.ITool.PrefilterCommand

@@ -117,7 +117,7 @@ Namespace UI
             ''' without one the file named after its type without the root namespace
             ''' ("Electrical.Settings").
             ''' </summary>
-            Private Shared Function ObjectInfo(target As Object) As Dictionary(Of String, String)
+            Friend Shared Function ObjectInfo(target As Object) As Dictionary(Of String, String)
                 Dim file As String = TryCast(target, DataTypes.IHasResources)?.ResourceFile
                 If String.IsNullOrEmpty(file) Then
                     file = target.GetType.FullName
@@ -180,11 +180,13 @@ Namespace UI
             Private ReadOnly _Target As Object
             Private ReadOnly _DisplayName As String
             Private ReadOnly _Description As String
+            Private ReadOnly _Strings As Dictionary(Of String, String)
 
             Public Sub New(inner As PropertyDescriptor, target As Object, strings As Dictionary(Of String, String))
                 MyBase.New(inner.Name, New Attribute() {})
                 _Inner = inner
                 _Target = target
+                _Strings = strings
                 Dim key = {inner.Name, "Name_" & inner.Name}.FirstOrDefault(Function(k) strings.ContainsKey(k))
                 _DisplayName = If(key Is Nothing, inner.Name, strings(key))
                 _Description = If(strings.ContainsKey("Desc_" & inner.Name), strings("Desc_" & inner.Name), "")
@@ -220,9 +222,28 @@ Namespace UI
             Public Overrides ReadOnly Property Converter As TypeConverter
                 Get
                     If _Inner.Converter.GetType Is GetType(TypeConverter) AndAlso _Inner.PropertyType.GetProperty("Name", GetType(String)) IsNot Nothing Then Return New NameConverter
+                    If _Inner.PropertyType.IsEnum Then Return New EnumNameConverter(_Inner.PropertyType, _Strings)
                     Return _Inner.Converter
                 End Get
             End Property
+            ''' <summary>An enum value shows the name its strings give "Enum.Value", else its member name.</summary>
+            Private Class EnumNameConverter
+                Inherits EnumConverter
+                Private ReadOnly _Strings As Dictionary(Of String, String)
+                Public Sub New(type As Type, strings As Dictionary(Of String, String))
+                    MyBase.New(type)
+                    _Strings = strings
+                End Sub
+                Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object
+                    Dim key = $"{EnumType.Name}.{value}"
+                    If destinationType Is GetType(String) AndAlso _Strings.ContainsKey(key) Then Return _Strings(key)
+                    Return MyBase.ConvertTo(context, culture, value, destinationType)
+                End Function
+                Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
+                    Dim key = _Strings.FirstOrDefault(Function(s) s.Key.StartsWith(EnumType.Name & ".") AndAlso s.Value.Equals(value)).Key
+                    Return If(key Is Nothing, MyBase.ConvertFrom(context, culture, value), [Enum].Parse(EnumType, key.Substring(EnumType.Name.Length + 1)))
+                End Function
+            End Class
             Private Class NameConverter
                 Inherits TypeConverter
                 Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object, destinationType As Type) As Object

@@ -13,7 +13,7 @@ Namespace Libraries.UI
         Implements IHasHelp
 
         Friend WithEvents MyTree As New System.Windows.Forms.TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
-        Friend ReadOnly Grid As New PropertyGrid With {.Dock = DockStyle.Fill, .ToolbarVisible = False, .HelpVisible = True}
+        Friend ReadOnly Grid As New PropertyGrid With {.Dock = DockStyle.Fill, .ToolbarVisible = False, .HelpVisible = True, .PropertySort = PropertySort.Alphabetical}
         Friend ReadOnly Split As New SplitContainer With {.Dock = DockStyle.Fill, .SplitterDistance = 300}
 
         Protected Sub New(name As String)
@@ -49,7 +49,10 @@ Namespace Libraries.UI
         End Sub
 
         Private Sub MyTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles MyTree.AfterSelect
-            Grid.SelectedObject = e.Node?.Tag
+            ' An item with a strings file (langres\ObjectInfo) shows the properties the file names, by those names.
+            Dim strings = If(e.Node?.Tag Is Nothing, Nothing, Electrical.UI.pnlSettingsView.PropertySubset.ObjectInfo(e.Node.Tag))
+            If strings Is Nothing OrElse strings.Count = 0 Then Grid.SelectedObject = e.Node?.Tag : Return
+            Grid.SelectedObject = New Electrical.UI.pnlSettingsView.PropertySubset(e.Node.Tag, strings.Keys.Where(Function(k) k.StartsWith("Name_")).Select(Function(k) k.Substring(5)).ToArray)
         End Sub
 
         Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
