@@ -238,5 +238,14 @@ Namespace Tests
         IO.File.Delete(logo)
     End Sub
 
+    ''' <summary>The page headers take the logo set last, not the first one they read.</summary>
+    <TestMethod()> Public Sub HeaderLogoFollowsALogoChange()
+        Dim rs As New VelmeMex.Reports.Settings()
+        rs.Logo = New Drawing.Bitmap(4, 4)
+        Assert.AreEqual(4, rs.LogoForHeader.Width)
+        rs.Logo = New Drawing.Bitmap(8, 8)
+        Assert.AreEqual(8, rs.LogoForHeader.Width)
+    End Sub
+
 End Class
 End Namespace

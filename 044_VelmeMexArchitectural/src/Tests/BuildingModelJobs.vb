@@ -42,6 +42,15 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub WallsOnASecondFloor_LeaveTheFirstFloorsDrawingWhole()
+      DrawBoxOfWalls()
+      Dim ground = pnl.Editor2d.ActiveFloorSketch
+      AddFloor()
+      DrawBoxOfWalls()
+      Assert.AreEqual(4, ground.Sketches.Where(Function(s) TypeOf s.Element Is Wall AndAlso s.Element.Floor Is ground.Floor).Count)
+    End Sub
+
+    <TestMethod>
     Public Sub CopyAndPasteOfAWall_AddsAWall()
       DrawBoxOfWalls()
       ClickTool("Arrow")

@@ -147,7 +147,7 @@ Partial Public NotInheritable Class Editor2D
 
             Dim AddedList As List(Of Element) = adel(added.Where(Function(e) e.Floor Is Nothing OrElse e.Floor Is esf.Floor OrElse e.IsVisibleInFloor(esf.Floor)))
             Dim DeletedList As List(Of Element) = adel(deleted)
-            DeletedList.AddRange(esf.Sketches.Select(Function(sk) sk.Element).Where(Function(e) Not e.IsVisibleInFloor(ActiveFloorSketch.Floor)))
+            DeletedList.AddRange(esf.Sketches.Select(Function(sk) sk.Element).Where(Function(e) Not e.IsVisibleInFloor(esf.Floor)))
             Dim ModifiedList As List(Of Element) = adel(modified.Where(Function(e) e.Floor Is Nothing OrElse e.Floor Is esf.Floor OrElse e.IsVisibleInFloor(esf.Floor)))
             esf.Resketch(AddedList, DeletedList, ModifiedList, lRedrawGrips, RedrawVD)
         Next

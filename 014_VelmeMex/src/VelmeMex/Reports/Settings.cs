@@ -132,8 +132,7 @@ namespace VelmeMex.Reports
         private Image _CachedLogoForHeader;
 
         /// <summary>
-        /// Decoded once and cached; later changes through Logo do not clear this cache, so it keeps
-        /// the first image read.
+        /// Decoded once and cached until Logo is set again.
         /// </summary>
         public Image LogoForHeader
         {
@@ -177,6 +176,7 @@ namespace VelmeMex.Reports
             }
             set
             {
+                this._CachedLogoForHeader = null;
                 // Null is stored as a single zero byte rather than an empty array, so the length-1
                 // checks in the getters can recognise it.
                 if (value == null)
