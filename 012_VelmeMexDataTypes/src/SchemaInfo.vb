@@ -31,9 +31,10 @@ Public Class SchemaInfo
         ''' </summary>
         Setup = NumericUpDown
         ''' <summary>
-        ''' A real number, edited as a number.
+        ''' A value read as a number: its own type picks the editor, as Undefined (a Double edits
+        ''' as a number, a text made from numbers, such as "92.0 %", shows as text).
         ''' </summary>
-        [Double] = NumericUpDown
+        [Double] = Undefined
         ''' <summary>
         ''' A yes/no value, edited in a combo box.
         ''' </summary>

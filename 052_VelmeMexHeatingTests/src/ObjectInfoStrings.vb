@@ -36,10 +36,12 @@ Imports VelmeMex.Localization
     End Sub
 
     ''' <summary>
-    ''' The heating grids (a room, a pipe, the radiator, DHW cylinder, boiler, heat pump and buffer
-    ''' tank placed, the riser diagram settings, the heating product families) show every row,
-    ''' category (and, for the placed elements, enum item) by an English name: no row is left without a name or named by its
-    ''' path, and no category shows its Cat_ key.
+    ''' The heating grids (a room, a pipe, the radiator, DHW cylinder, boiler, heat pump, buffer
+    ''' tank, supply and return air diffusers, heat recovery ventilator and heating boiler placed,
+    ''' the riser diagram settings, the heating product families) show every row, category (and,
+    ''' for the placed elements, enum item) by an English name: no row is left without a name or
+    ''' named by its path, no category shows its Cat_ key, and a placed element's rows sit under
+    ''' a heading.
     ''' </summary>
     <TestMethod()> Public Sub HeatingGrids_NameEveryRowAndCategory()
         Abbreviations.TestInitialize()
@@ -55,9 +57,15 @@ Imports VelmeMex.Localization
         Architectural.Tests.Abbreviations.ClickTool("DHWBoiler")
         Click(New Geometry.Point(-2, 1, 0, -1, -1), Keys.None)
         Dim dhw = Architectural.Tests.Abbreviations.bld.Elements.Last
+        Dim placed As New List(Of Object)
+        For Each tool In {"AirDiffuserCeilingSupply", "AirDiffuserWallReturn", "HeatRecoveryVentilator", "HeatingBoiler"}
+            Architectural.Tests.Abbreviations.ClickTool(tool)
+            Click(New Geometry.Point(-5 + placed.Count, 3, 0, -1, -1), Keys.None)
+            placed.Add(Architectural.Tests.Abbreviations.bld.Elements.Last)
+        Next
 
         Dim unnamed As New List(Of String)
-        For Each obj As Object In {room, pipe, rad, dhw, AddWallhungBoiler(-5, 1), AddHeatPumpMono(New Geometry.Point(-4, 1, 0, -1, -1)), AddBufferTank(-3, 4)}
+        For Each obj As Object In {room, pipe, rad, dhw, AddWallhungBoiler(-5, 1), AddHeatPumpMono(New Geometry.Point(-4, 1, 0, -1, -1)), AddBufferTank(-3, 4)}.Concat(placed)
             Dim pg As New WindowsForms.XPropertyGrid("English")
             pnl.ExtraTools.InitiatePropertyGrid(pg, New List(Of Object) From {obj})
             pg.Source = obj
@@ -80,7 +88,7 @@ Imports VelmeMex.Localization
     ''' <summary>
     ''' The rows of a grid whose name is missing or is their path while the strings file holds
     ''' no such name, the categories that show no caption or their Cat_ key, and (items) the enum
-    ''' items the strings file does not name.
+    ''' items the strings file does not name and the rows under no heading.
     ''' </summary>
     Private Shared Function UnnamedRows(rows As IEnumerable(Of WindowsForms.PropertiesGrid.PropData), owner As DataTypes.IHasResources, Optional items As Boolean = False) As IEnumerable(Of String)
         Dim strings = ResourceFiles.LoadLocalizedObjectInfo(owner.ResourceFile, "English")
@@ -89,6 +97,8 @@ Imports VelmeMex.Localization
             If row.Name = "" OrElse (row.Name = row.Path AndAlso Not strings.ContainsKey(row.Path) AndAlso Not strings.ContainsKey("Name_" & row.Path)) Then result.Add($"{owner.GetType.Name}.{row.Path}")
             If items AndAlso row.ComboBoxItems.Any(Function(c) TypeOf c.Item Is [Enum] AndAlso Not strings.ContainsKey($"{c.Item.GetType.Name}.{c.Item}")) Then result.Add($"{owner.GetType.Name}.{row.Path} items")
             If row.Category <> "" AndAlso (row.CategoryCaption = "" OrElse row.CategoryCaption.StartsWith("Cat_")) Then result.Add($"{owner.GetType.Name}:{row.Category}")
+            ' (The buffer tank's tool gives its b3/b4 accessory rows a category only once they hold accessories.)
+            If items AndAlso row.Category = "" AndAlso row.ParentPropData Is Nothing AndAlso TypeOf owner IsNot Elements.BufferTank Then result.Add($"{owner.GetType.Name}: {row.Path} has no heading")
             If row.SubProperties.Any Then result.AddRange(UnnamedRows(row.SubProperties, owner, items).Select(Function(r) $"{row.Path}/{r}"))
         Next
         Return result.Distinct

@@ -27,6 +27,7 @@ Public Class AirDiffuser
     Protected _Operation As New TInteger(CInt(DiffuserOperation.SupplyAir), "", "", , , 1, "", "", True, "Cat_General", SchemaInfo.PropType.LocStrPermanent, "")
     Protected _Installation As New TInteger(CInt(DiffuserInstallation.CeilingMounted), "", "", , , 1, "", "", True, "Cat_General", SchemaInfo.PropType.LocStrPermanent, "")
     Protected _LinearDiffuserLength As New TDoubleU(1.0, 801, "L", "N3", 0.1, 20, 0.1, , , True, "Cat_Model")
+    Protected _Q_User As New TDoubleU(0, 301, "Q", "N0", 0, Decimal.MaxValue, 1, , , True, "Cat_General")
     Protected _PlenumSide As New TInteger(CInt(ModelConnection.Sides.Top), "", "", , , 1, "", "", True, "Cat_PlenumBox")
     Protected _PlenumHeight As New TDouble(200, "H", "N0", 0, Decimal.MaxValue, 1, "", "", True, "Cat_PlenumBox")
     Protected _SpigotDiameter As New TInteger(0, "", "", , , 1, "", "", True, "Cat_PlenumBox")
@@ -115,6 +116,153 @@ Public Class AirDiffuser
         Get
             If Not IsLinearModel Then Return 0
             Return Units.UnitConverter.Convert(LinearDiffuserLength, Building.LengthUnit, 801)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The air flow the user gives the diffuser [m³/h], as its model's technical data reads it.
+    ''' </summary>
+    Public Property Q_User As Double
+        Get
+            Return _Q_User.Value
+        End Get
+        Set(value As Double)
+            _Q_User.Value = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The air flow per metre of a linear diffuser; 0 for other diffusers.
+    ''' </summary>
+    <PropertyCategory("General")>
+    Public ReadOnly Property Q_User_per_m As Double
+        Get
+            If Length_m <= 0 Then Return 0
+            Return Q_User / Length_m
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The flow the model's technical data is read at: a linear model's data is given per
+    ''' running metre.
+    ''' </summary>
+    Private ReadOnly Property ModelQ As Double
+        Get
+            Return If(IsLinearModel, Q_User_per_m, Q_User)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The duct route that starts or ends at the diffuser, "-" when none does.
+    ''' </summary>
+    <PropertyCategory("General")>
+    Public ReadOnly Property PipeRouteName As String
+        Get
+            If Project Is Nothing Then Return "-"
+            Return If(Project.PipeRoutes.FirstOrDefault(Function(pr) pr.FromElement Is Me OrElse pr.ToElement Is Me)?.Name, "-")
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The fan coil unit a duct joins to the diffuser, or Nothing.
+    ''' </summary>
+    <PropertyCategory("General")>
+    Public ReadOnly Property ConnectedToFCU As FanCoilUnit
+        Get
+            Return ConnectedPipes.Select(Function(p) If(p.FromElement Is Me, p.ToElement, p.FromElement)).OfType(Of FanCoilUnit).FirstOrDefault
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The face of the model: length (a linear diffuser's own) x width x height, or the diameter
+    ''' x height of a round face.
+    ''' </summary>
+    <PropertyCategory("Model")>
+    Public ReadOnly Property ModelDimensions As String
+        Get
+            If Model Is Nothing Then Return "-"
+            If IsLinearModel Then Return DimensionsText(Units.UnitConverter.Convert(LinearDiffuserLength, Building.LengthUnit, Project.Units.Unit_Dimensions), Model.STOMIO_W, Model.STOMIO_H)
+            If Model.AirDiffuserTable.FaceShape = ShapeGeometry.Rectangular Then Return DimensionsText(Model.STOMIO_L, Model.STOMIO_W, Model.STOMIO_H)
+            Return "Ø" & DimensionsText(Model.STOMIO_Diam, Model.STOMIO_H)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property ModelWeight As Double
+        Get
+            Return If(Model?.KG, 0)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The flows the model's technical data covers, per metre for a linear model.
+    ''' </summary>
+    <PropertyCategory("Model")>
+    Public ReadOnly Property ModelFlowRateRange As String
+        Get
+            If Model Is Nothing Then Return "-"
+            Return $"{Model.Qmin:N0}-{Model.Qmax:N0} {Units.UnitConverter.GetUnitDescription(301, False)}{If(IsLinearModel, "/m", "")}"
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Total pressure drop, exit air velocity, sound power level and throw to a final velocity of
+    ''' 0.5 m/s, read from the model's technical data at the diffuser's air flow; the _max values
+    ''' at the model's largest flow. 0 without a model.
+    ''' </summary>
+    <PropertyCategory("Model")>
+    Public ReadOnly Property Dpt As Double
+        Get
+            Return If(Model?.GetDptByInterpolation(ModelQ), 0)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property Dpt_max As Double
+        Get
+            Return If(Model?.GetDptByInterpolation(Model.Qmax), 0)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property V As Double
+        Get
+            Return If(Model?.GetVByInterpolation(ModelQ), 0)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property V_max As Double
+        Get
+            Return If(Model?.GetVByInterpolation(Model.Qmax), 0)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property LWA As Double
+        Get
+            Return If(Model?.GetLwaByInterpolation(ModelQ), 0)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property LWA_max As Double
+        Get
+            Return If(Model?.GetLwaByInterpolation(Model.Qmax), 0)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property T05 As Double
+        Get
+            Return If(Model?.GetT05ByInterpolation(ModelQ), 0)
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property T05_max As Double
+        Get
+            Return If(Model?.GetT05ByInterpolation(Model.Qmax), 0)
         End Get
     End Property
 

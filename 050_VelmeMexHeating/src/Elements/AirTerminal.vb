@@ -104,6 +104,7 @@ Public MustInherit Class AirTerminal
         End Set
     End Property
 
+    <PropertyCategory("General")>
     Public Property Room As Room
         Get
             Return CType(_Room.Obj, Room)
@@ -133,6 +134,7 @@ Public MustInherit Class AirTerminal
         End Set
     End Property
 
+    <PropertyCategory("General")>
     Public ReadOnly Property FlatName As String
         Get
             Return If(Flat?.Name, "-")
@@ -180,17 +182,45 @@ Public MustInherit Class AirTerminal
         End Get
     End Property
 
+    <PropertyCategory("Model")>
     Public ReadOnly Property ModelBrandName As String
         Get
             Return ProductTable?.ManufacturerName
         End Get
     End Property
 
+    <PropertyCategory("Model")>
     Public ReadOnly Property ModelSeriesName As String
         Get
             Return ProductTable?.CategoryName
         End Get
     End Property
+
+    ''' <summary>
+    ''' The model's data sheet link and web search text, shown in the property grid.
+    ''' </summary>
+    <PropertyCategory("Model")>
+    Public ReadOnly Property ModelURL As String
+        Get
+            Return ProductModel?.ModelURL
+        End Get
+    End Property
+
+    <PropertyCategory("Model")>
+    Public ReadOnly Property ModelGSearch As String
+        Get
+            Return ProductModel?.ModelGSearch
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The sizes joined by "x" in the project's dimension unit: whole millimetres, or inches with
+    ''' two decimals.
+    ''' </summary>
+    Protected Function DimensionsText(ParamArray sizes As Double()) As String
+        Dim mm = Project.Units.Unit_Dimensions = VelmeMex.Units.Dimensions.mm
+        Return String.Join("x", sizes.Select(Function(s) s.ToString(If(mm, "N0", "N2")))) & If(mm, " mm", " in")
+    End Function
 
 #End Region
 

@@ -430,6 +430,7 @@ Namespace Elements
         ''' <summary>
         ''' The mean water temperature [°C].
         ''' </summary>
+        <PropertyCategory("Model")>
         Public ReadOnly Property thita_m As Double
             Get
                 Return (thita_V + thita_R) / 2
@@ -474,6 +475,7 @@ Namespace Elements
         ''' The pressure drop of the emitter itself, without its valves, in the project's water
         ''' pressure drop unit.
         ''' </summary>
+        <PropertyCategory("Calculations")>
         Public Overridable ReadOnly Property PD_without_valves As Double
             Get
                 Return 0

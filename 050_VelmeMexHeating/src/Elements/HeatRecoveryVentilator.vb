@@ -43,6 +43,17 @@ Public Class HeatRecoveryVentilator
     End Property
 
     ''' <summary>
+    ''' Length x height x depth of the model.
+    ''' </summary>
+    <PropertyCategory("Model")>
+    Public ReadOnly Property ModelDimensions As String
+        Get
+            If Model Is Nothing Then Return "-"
+            Return DimensionsText(Model.Length, Model.Height, Model.Depth)
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The four spigots of the model that exist, placed on the drawing.
     ''' </summary>
     Public Overrides ReadOnly Property ConnectionSpigots As List(Of ConnectionPort)

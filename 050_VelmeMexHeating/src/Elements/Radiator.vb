@@ -275,6 +275,7 @@ Public Class Radiator
     ''' <summary>
     ''' The radiator exponent n of the table; 1.3 when no table is set.
     ''' </summary>
+    <PropertyCategory("Model")>
     Public ReadOnly Property Exponent_n As Double
         Get
             Dim n = If(ModelTable?.Exponent_n, 0)
@@ -285,18 +286,21 @@ Public Class Radiator
     ''' <summary>
     ''' Rated output Pn of the model for its temperature group [W].
     ''' </summary>
+    <PropertyCategory("Model")>
     Public ReadOnly Property Pn As Double
         Get
             Return If(Model?.GetPn(thita_V), 0)
         End Get
     End Property
 
+    <PropertyCategory("Model")>
     Public ReadOnly Property DTn As Double
         Get
             Return If(Model?.GetDTn(thita_V), 0)
         End Get
     End Property
 
+    <PropertyCategory("Model")>
     Public ReadOnly Property TemperatureGroupCat As String
         Get
             Return If(Model?.GetTemperatureGroup(thita_V), "-")
@@ -306,6 +310,7 @@ Public Class Radiator
     ''' <summary>
     ''' The actual temperatures the output Pc is given at, e.g. "(70/60/20°C)".
     ''' </summary>
+    <PropertyCategory("Model")>
     Public ReadOnly Property TemperatureGroup As String
         Get
             Return $"({thita_V:N0}/{thita_R:N0}/{RoomThita_i:N0}°C)"
@@ -325,6 +330,7 @@ Public Class Radiator
     ''' The factor (Δθn / Δθ)^n that brings an output at the actual temperatures to the rating
     ''' conditions; 1 when the actual excess temperature is not positive.
     ''' </summary>
+    <PropertyCategory("Model")>
     Public ReadOnly Property CoefK As Double
         Get
             If DT <= 0 OrElse DTn <= 0 Then Return 1
@@ -335,18 +341,21 @@ Public Class Radiator
     ''' <summary>
     ''' The output at the actual temperatures, Pc = Pn / CoefK [W].
     ''' </summary>
+    <PropertyCategory("Model")>
     Public ReadOnly Property Pc As Double
         Get
             Return Pn / CoefK
         End Get
     End Property
 
+    <PropertyCategory("Model")>
     Public ReadOnly Property Weight As Double
         Get
             Return If(Model?.KG, 0)
         End Get
     End Property
 
+    <PropertyCategory("Model")>
     Public ReadOnly Property Water_lt As Double
         Get
             Return If(Model?.WATER_LT, 0)
@@ -356,6 +365,7 @@ Public Class Radiator
     ''' <summary>
     ''' KVs of the built-in or inlet valve [m³/h]; 0 when there is none.
     ''' </summary>
+    <PropertyCategory("Calculations")>
     Public ReadOnly Property KVS As Double
         Get
             Dim valve = If(Model?.BuiltInValve, InletAccessory?.Model)
