@@ -18,7 +18,8 @@ Imports VelmeMex.Localization
             New Elements.SymbolsLegend(), "Title", New Elements.FanCoilUnit(), "Sigma_H",
             New VelmeMex.Piping.Elements.Manifold(), "IsSplitterElement", New VelmeMex.Piping.Elements.Pump(), "HP1",
             prjh.HydronicTreeSettings, "Cat_FlatRootNode", prjh.Building.ConstructionTypes(0), "WALL_CN",
-            prjh.Building.OpeningTypes(0), "Pane_Frame_psi"}
+            prjh.Building.OpeningTypes(0), "Pane_Frame_psi", New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(), "Sizing.ByUser",
+            New Schedule(), "FirstMonth"}
         For i = 0 To cases.Length - 1 Step 2
             Dim file = CType(cases(i), DataTypes.IHasResources).ResourceFile
             Assert.IsTrue(ResourceFiles.LoadLocalizedObjectInfo(file, "English").ContainsKey(CStr(cases(i + 1))), file)
@@ -36,9 +37,11 @@ Imports VelmeMex.Localization
     End Sub
 
     ''' <summary>
-    ''' The heating grids (a room, a pipe, the riser diagram settings, the heating product
-    ''' families) show every row and category by an English name: no row is left without a
-    ''' name or named by its path, and no category shows its Cat_ key.
+    ''' The heating grids (a room, a pipe, a pipe fitting, the DX air conditioners, an underfloor
+    ''' circuit and a dry underfloor slab, the riser diagram settings, the heating product
+    ''' families) show every row and category by an English name, the placed elements their enum
+    ''' choices too: no row is left without a name or named by its path, no category shows its
+    ''' Cat_ key.
     ''' </summary>
     <TestMethod()> Public Sub HeatingGrids_NameEveryRowAndCategory()
         Abbreviations.TestInitialize()
@@ -51,13 +54,24 @@ Imports VelmeMex.Localization
         Click(m.GetFirstUnconnectedSecondaryPortsPairedPoint, Keys.None)
         Click(rad.GetUnconnectedDoublePipeConnectionPoint, Keys.None)
         Dim pipe = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().First
+        For Each tool In {"DXAirConditionerSplit", "DXAirConditionerOutDoor", "DXAirConditionerInDoor"}
+            Architectural.Tests.Abbreviations.ClickTool(tool)
+            Click(New Geometry.Point(6, 2, 0, -1, -1), New Geometry.Point(6, 4, 0, -1, -1))
+        Next
+        ClickFloorHeatingTool()
+        ClickBoxPoints(-5.5, 0.5, 3, 3, True, True)
+        Click(-5.5, 1)
+        frm.ClickRibbonButton("UFHDryCreateSlab")
+        Click(-3, 3)
+        Dim placed = Architectural.Tests.Abbreviations.bld.Elements.Where(Function(e) TypeOf e Is Elements.DXAirConditioner OrElse TypeOf e Is Elements.UnderfloorCircuit OrElse TypeOf e Is Elements.UFHSlab)
+        Assert.AreEqual(5, placed.Select(Function(e) e.GetType).Distinct.Count)
 
         Dim unnamed As New List(Of String)
-        For Each obj As Object In {room, pipe}
+        For Each obj As Object In {room, pipe, Architectural.Tests.Abbreviations.bld.Elements.OfType(Of VelmeMex.Piping.Elements.PipeFitting).First}.Concat(placed)
             Dim pg As New WindowsForms.XPropertyGrid("English")
             pnl.ExtraTools.InitiatePropertyGrid(pg, New List(Of Object) From {obj})
             pg.Source = obj
-            unnamed.AddRange(UnnamedRows(pg.Properties, CType(obj, DataTypes.IHasResources)))
+            unnamed.AddRange(UnnamedRows(pg.Properties, CType(obj, DataTypes.IHasResources), obj IsNot room AndAlso obj IsNot pipe))
         Next
         Dim riser As New VelmeMex.Piping.UI.pnlRiser(prjh)
         unnamed.AddRange(UnnamedRows(VelmeMex.Tests.ControlTester.GetAllChildControlsFlattened(riser).OfType(Of WindowsForms.PropertiesGrid).First.Properties, prjh.RiserSettings))
@@ -75,15 +89,17 @@ Imports VelmeMex.Localization
 
     ''' <summary>
     ''' The rows of a grid whose name is missing or is their path while the strings file holds
-    ''' no such name, and the categories that show no caption or their Cat_ key.
+    ''' no such name, the categories that show no caption or their Cat_ key, and (checkItems) the
+    ''' enum combos that show a choice by its member name, having no EnumName.Value name for it.
     ''' </summary>
-    Private Shared Function UnnamedRows(rows As IEnumerable(Of WindowsForms.PropertiesGrid.PropData), owner As DataTypes.IHasResources) As IEnumerable(Of String)
+    Private Shared Function UnnamedRows(rows As IEnumerable(Of WindowsForms.PropertiesGrid.PropData), owner As DataTypes.IHasResources, Optional checkItems As Boolean = False) As IEnumerable(Of String)
         Dim strings = ResourceFiles.LoadLocalizedObjectInfo(owner.ResourceFile, "English")
         Dim result As New List(Of String)
         For Each row In rows
             If row.Name = "" OrElse (row.Name = row.Path AndAlso Not strings.ContainsKey(row.Path) AndAlso Not strings.ContainsKey("Name_" & row.Path)) Then result.Add($"{owner.GetType.Name}.{row.Path}")
             If row.Category <> "" AndAlso (row.CategoryCaption = "" OrElse row.CategoryCaption.StartsWith("Cat_")) Then result.Add($"{owner.GetType.Name}:{row.Category}")
-            If row.SubProperties.Any Then result.AddRange(UnnamedRows(row.SubProperties, owner).Select(Function(r) $"{row.Path}/{r}"))
+            If checkItems AndAlso row.ComboBoxItems.Any(Function(c) TypeOf c.Item Is [Enum] AndAlso c.Text = c.Item.ToString AndAlso Not strings.ContainsKey($"{c.Item.GetType.Name}.{c.Item}")) Then result.Add($"{owner.GetType.Name}.{row.Path} items")
+            If row.SubProperties.Any Then result.AddRange(UnnamedRows(row.SubProperties, owner, checkItems).Select(Function(r) $"{row.Path}/{r}"))
         Next
         Return result.Distinct
     End Function

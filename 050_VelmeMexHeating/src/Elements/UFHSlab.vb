@@ -165,6 +165,7 @@ Public Class UFHSlab
     ''' <summary>
     ''' Gets the Area of the UFH Slab in m²
     ''' </summary>
+    <VelmeMex.Localization.Attributes.PropertyCategory("Geometry")>
     Public ReadOnly Property Area() As Double
         Get
             ' Abs keeps the area non-negative whatever sign PerimeterPline.Area returns.
@@ -174,6 +175,7 @@ Public Class UFHSlab
     ''' <summary>
     ''' Gets or sets the maximum allowed circuit length.
     ''' </summary>
+    <VelmeMex.Localization.Attributes.PropertyCategory("Circuits")>
     Public Property MaxCircuitLength() As Double
         Get
             Return _MaxCircuitLen
@@ -185,6 +187,7 @@ Public Class UFHSlab
     ''' <summary>
     ''' Gets the Recommended circuits of this UFH Slab based on a 10W/m² area loss
     ''' </summary>
+    <VelmeMex.Localization.Attributes.PropertyCategory("Circuits")>
     Public ReadOnly Property RecommendedCircuits() As Double
 		Get
 			Dim wspunit_area As Double = 10
@@ -196,6 +199,7 @@ Public Class UFHSlab
     ''' <summary>
     ''' Gets the Height of the UFH Slab in meters
     ''' </summary>
+    <VelmeMex.Localization.Attributes.PropertyCategory("Geometry")>
     Public ReadOnly Property Height() As Double
 		Get
             ' Only the first tile is read. With no tiles the height is 0.035 m.
