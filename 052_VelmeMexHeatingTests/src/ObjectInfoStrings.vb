@@ -20,7 +20,8 @@ Imports VelmeMex.Localization
             New VelmeMex.Piping.Elements.Manifold(), "IsSplitterElement", New VelmeMex.Piping.Elements.Pump(), "HP1",
             prjh.HydronicTreeSettings, "Cat_FlatRootNode", prjh.Building.ConstructionTypes(0), "WALL_CN",
             prjh.Building.OpeningTypes(0), "Pane_Frame_psi", New Architectural.Elements.Symbol(), "InsertionPointX",
-            New Architectural.Elements.Annotation(), "TextAlignments.TopLeft", New Architectural.Elements.Roof("", "", "R", Nothing, {}, outline, 0, outline, 30, Nothing, Nothing), "Cat_Analysis"}
+            New Architectural.Elements.Annotation(), "TextAlignments.TopLeft", New Architectural.Elements.Roof("", "", "R", Nothing, {}, outline, 0, outline, 30, Nothing, Nothing), "Cat_Analysis",
+            New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(), "Sizing.ByUser", New Schedule(), "FirstMonth"}
         For i = 0 To cases.Length - 1 Step 2
             Dim file = CType(cases(i), DataTypes.IHasResources).ResourceFile
             Assert.IsTrue(ResourceFiles.LoadLocalizedObjectInfo(file, "English").ContainsKey(CStr(cases(i + 1))), file)
@@ -38,12 +39,12 @@ Imports VelmeMex.Localization
     End Sub
 
     ''' <summary>
-    ''' The heating grids (a room, a pipe, the radiator, DHW cylinder, boiler, heat pump, buffer
-    ''' tank, supply and return air diffusers, heat recovery ventilator and heating boiler placed,
-    ''' the riser diagram settings, the heating product families) show every row, category (and,
-    ''' for the placed elements, enum item) by an English name: no row is left without a name or
-    ''' named by its path, no category shows its Cat_ key, and a placed element's rows sit under
-    ''' a heading.
+    ''' The heating grids (a room, a pipe, a pipe fitting, the radiator, DHW cylinder, boiler, heat
+    ''' pump, buffer tank, supply and return air diffusers, heat recovery ventilator, heating boiler,
+    ''' the DX air conditioners, an underfloor circuit and a dry underfloor slab placed, the riser
+    ''' diagram settings, the heating product families) show every row, category (and, for the
+    ''' placed elements, enum item) by an English name: no row is left without a name or named by
+    ''' its path, no category shows its Cat_ key, and a placed element's rows sit under a heading.
     ''' </summary>
     <TestMethod()> Public Sub HeatingGrids_NameEveryRowAndCategory()
         Abbreviations.TestInitialize()
@@ -56,6 +57,17 @@ Imports VelmeMex.Localization
         Click(m.GetFirstUnconnectedSecondaryPortsPairedPoint, Keys.None)
         Click(rad.GetUnconnectedDoublePipeConnectionPoint, Keys.None)
         Dim pipe = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().First
+        For Each tool In {"DXAirConditionerSplit", "DXAirConditionerOutDoor", "DXAirConditionerInDoor"}
+            Architectural.Tests.Abbreviations.ClickTool(tool)
+            Click(New Geometry.Point(6, 2, 0, -1, -1), New Geometry.Point(6, 4, 0, -1, -1))
+        Next
+        ClickFloorHeatingTool()
+        ClickBoxPoints(-5.5, 0.5, 3, 3, True, True)
+        Click(-5.5, 1)
+        frm.ClickRibbonButton("UFHDryCreateSlab")
+        Click(-3, 3)
+        Dim dxAndUnderfloor = Architectural.Tests.Abbreviations.bld.Elements.Where(Function(e) TypeOf e Is Elements.DXAirConditioner OrElse TypeOf e Is Elements.UnderfloorCircuit OrElse TypeOf e Is Elements.UFHSlab)
+        Assert.AreEqual(5, dxAndUnderfloor.Select(Function(e) e.GetType).Distinct.Count)
         Architectural.Tests.Abbreviations.ClickTool("DHWBoiler")
         Click(New Geometry.Point(-2, 1, 0, -1, -1), Keys.None)
         Dim dhw = Architectural.Tests.Abbreviations.bld.Elements.Last
@@ -67,7 +79,7 @@ Imports VelmeMex.Localization
         Next
 
         Dim unnamed As New List(Of String)
-        For Each obj As Object In {room, pipe, rad, dhw, AddWallhungBoiler(-5, 1), AddHeatPumpMono(New Geometry.Point(-4, 1, 0, -1, -1)), AddBufferTank(-3, 4)}.Concat(placed)
+        For Each obj As Object In {room, pipe, Architectural.Tests.Abbreviations.bld.Elements.OfType(Of VelmeMex.Piping.Elements.PipeFitting).First, rad, dhw, AddWallhungBoiler(-5, 1), AddHeatPumpMono(New Geometry.Point(-4, 1, 0, -1, -1)), AddBufferTank(-3, 4)}.Concat(placed).Concat(dxAndUnderfloor)
             Dim pg As New WindowsForms.XPropertyGrid("English")
             pnl.ExtraTools.InitiatePropertyGrid(pg, New List(Of Object) From {obj})
             pg.Source = obj
@@ -90,14 +102,15 @@ Imports VelmeMex.Localization
     ''' <summary>
     ''' The rows of a grid whose name is missing or is their path while the strings file holds
     ''' no such name, the categories that show no caption or their Cat_ key, and (items) the enum
-    ''' items the strings file does not name and the rows under no heading.
+    ''' combos that show a choice by its member name, having no EnumName.Value name for it, and the
+    ''' rows under no heading.
     ''' </summary>
     Private Shared Function UnnamedRows(rows As IEnumerable(Of WindowsForms.PropertiesGrid.PropData), owner As DataTypes.IHasResources, Optional items As Boolean = False) As IEnumerable(Of String)
         Dim strings = ResourceFiles.LoadLocalizedObjectInfo(owner.ResourceFile, "English")
         Dim result As New List(Of String)
         For Each row In rows
             If row.Name = "" OrElse (row.Name = row.Path AndAlso Not strings.ContainsKey(row.Path) AndAlso Not strings.ContainsKey("Name_" & row.Path)) Then result.Add($"{owner.GetType.Name}.{row.Path}")
-            If items AndAlso row.ComboBoxItems.Any(Function(c) TypeOf c.Item Is [Enum] AndAlso Not strings.ContainsKey($"{c.Item.GetType.Name}.{c.Item}")) Then result.Add($"{owner.GetType.Name}.{row.Path} items")
+            If items AndAlso row.ComboBoxItems.Any(Function(c) TypeOf c.Item Is [Enum] AndAlso c.Text = c.Item.ToString AndAlso Not strings.ContainsKey($"{c.Item.GetType.Name}.{c.Item}")) Then result.Add($"{owner.GetType.Name}.{row.Path} items")
             If row.Category <> "" AndAlso (row.CategoryCaption = "" OrElse row.CategoryCaption.StartsWith("Cat_")) Then result.Add($"{owner.GetType.Name}:{row.Category}")
             ' (The buffer tank's tool gives its b3/b4 accessory rows a category only once they hold accessories.)
             If items AndAlso row.Category = "" AndAlso row.ParentPropData Is Nothing AndAlso TypeOf owner IsNot Elements.BufferTank Then result.Add($"{owner.GetType.Name}: {row.Path} has no heading")
