@@ -66,6 +66,27 @@ Namespace Tests
             CollectionAssert.IsSubsetOf(board.AllCircuits.ToList, circuits.ToList)
         End Sub
 
+        ''' <summary>A board picked in the cable tool's combo on the ribbon's open overflow: the ribbon is built anew and its old overflow leaves no disposed strip holding the keys and clicks (the next click read its handle and ended the program).</summary>
+        <TestMethod()> Public Sub BoardPickedOnTheRibbonOverflowLeavesTheRibbonUsable()
+            Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
+            ' Shown as after start-up (no welcome screen), so the ribbon has its handles and overflow.
+            VelmeMex.Applications.MainForms.FormsApplication.MainFormShown = True
+            frm.Show()
+            Dim tool = ClickToolAt("CableLineTool", Nothing)
+            Application.DoEvents()
+            Dim ribbon = frm.Controls.OfType(Of Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea).Single(Function(a) a.Dock = DockStyle.Top).Controls.OfType(Of TabControl).Single
+            ribbon.SelectedTab = ribbon.TabPages("TabModel")
+            Dim strip = ribbon.SelectedTab.Controls.OfType(Of ToolStrip).Single
+            strip.OverflowButton.ShowDropDown()
+            Dim combo = CType(strip.Items("CableLinePinakas"), ToolStripComboBox)
+            combo.SelectedIndex = combo.Items.Cast(Of Object).ToList.FindIndex(Function(i) i.ToString = board.ShortName)
+            Application.DoEvents()
+            Dim capture = CType(GetType(Application).GetProperty("KeyboardCapture", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Static).GetValue(Nothing), Control)
+            frm.Hide()
+            Assert.IsFalse(capture IsNot Nothing AndAlso capture.IsDisposed)
+            Assert.AreSame(board, CType(tool.Toolset.GetTool("CableLinePinakas"), Combobox).Value)
+        End Sub
+
         <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
@@ -170,6 +191,13 @@ Namespace Tests
             Dim file = IO.Path.Combine(docs, "PV string energy output.pdf")
             Assert.IsTrue(IO.File.Exists(file), file)
             IO.File.Delete(file)
+        End Sub
+
+        ''' <summary>The string's monthly output chart, its one series unlabelled, lies where its axes are: its legend adds no far border.</summary>
+        <TestMethod()> Public Sub PVOutputChartLiesWithinItsAxes()
+            Dim doc As New VelmeMex.Drawings.Document()
+            Charts.PVOutputChart.ForPvString(StringInAthens(New ElectricalProject("Job PV chart", ElectricalStandard.HD384, ""))).Draw(doc, Nothing)
+            Assert.IsTrue(doc.vdDoc.Model.GetExtents().Width < 1000)
         End Sub
 
         <TestMethod()> Public Sub UnassignedCableLineIsDescribedByItsName()
