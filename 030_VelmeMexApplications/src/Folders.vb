@@ -112,13 +112,15 @@ Public Class Folders
 
     ''' <summary>
     ''' Joins the parts below the folder, each part split on "\" and "/"; a segment is matched to
-    ''' an existing entry of its folder ignoring case when no entry has exactly its name.
+    ''' an existing entry of its folder ignoring case when no entry has exactly its name. A rooted
+    ''' part starts again from its root, as Path.Combine does.
     ''' </summary>
     Private Shared Function Combine(folder As String, parts() As String) As String
         Dim result As String = folder
         If parts Is Nothing Then Return result
         For Each part In parts
             If String.IsNullOrEmpty(part) Then Continue For
+            If Path.IsPathRooted(part) Then result = Path.GetPathRoot(part)
             For Each segment In part.Split({"\"c, "/"c}, StringSplitOptions.RemoveEmptyEntries)
                 result = Path.Combine(result, MatchCase(result, segment))
             Next

@@ -53,6 +53,21 @@ Public Class ArchTools
 		End While
 	End Sub
 
+	''' <summary>
+	''' With no symbol chosen before, the symbol tool takes the first drawing under Symbols beside
+	''' the program; the symbol it places is drawn from that file, not as a missing one.
+	''' </summary>
+	<TestMethod>
+	Public Sub SymbolTool_PlacesAShippedSymbol()
+		bld.ToolSettings.LastSelectedSymbolFile = ""
+		frm.ClickBuildingModelRibbonTab()
+		frm.ClickRibbonButton("SymbolTool")
+		pnl.Editor2dClick(New Point(1, 3))
+		Dim symbol = bld.Elements.OfType(Of Symbol).Last
+		Dim sketch = symbol.GetSketch(New VelmeMex.Drawings.Document().vdDoc, False, Sketches.Sketcher2D.SketchType.Normal)
+		Assert.IsFalse(sketch.Figures.OfType(Of VectorDraw.Professional.vdFigures.vdText).Any, symbol.File)
+	End Sub
+
 End Class
 
 End Namespace

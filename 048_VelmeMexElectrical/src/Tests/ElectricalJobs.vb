@@ -33,6 +33,19 @@ Namespace Tests
             Assert.IsTrue(project.Building.ConstructionTypes.Any(Function(c) c.ElementType = Architectural.Elements.ConstructionType.ElementTypes.Walls))
         End Sub
 
+        <TestMethod()> Public Sub SampleProjectHasTheTypesTheRoofToolDrawsWith()
+            ' The roof tool's toolset offers the project's window types for skylights, and the tool
+            ' draws with a roof construction type: a sample carries the template's, as a new project does.
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+            IO.File.Copy(Global.VelmeMex.Applications.Application.Current.Folders.StartupPath("sample_projects", "Apartment block.elecproj"), file)
+            Dim result As VelmeMex.Projects.Project.OpenProjectResult
+            Dim opened = CType(VelmeMex.Tests.TestBed.Current.OpenProject(file, result), ElectricalProject)
+            opened.Unlock()
+            IO.File.Delete(file)
+            Dim toolset As New Architectural.Tools.RoofToolset(opened.Building)
+            Assert.IsTrue(opened.Building.ConstructionTypes.Any(Function(c) c.ElementType = Architectural.Elements.ConstructionType.ElementTypes.Roofs))
+        End Sub
+
         <TestMethod()> Public Sub SinglelinePageStandsOnItsForm()
             ' A board's single-line diagram split in forms, as the reports and the board's PDF draw
             ' it: the page holds the A3 print form around the diagram.
