@@ -42,6 +42,16 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlPipingModels_GridHeadings()
+        ' The pipe, manifold and pump families' models grid reads its column headings from the panels' strings.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.RigidPipes}, "")
+            pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            Dim grid = CType(pnl.Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Assert.AreEqual("Name", grid.DisplayLayout.Bands(0).Columns("Name").Header.Caption)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

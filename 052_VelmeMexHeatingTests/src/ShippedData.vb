@@ -198,7 +198,7 @@ Imports VelmeMex.Piping.Elements
     ''' <summary>
     ''' Each family of the shipped pipe, duct and manifold libraries, which carry the plan kinds of
     ''' pipe and manifold, has its library's category (the products panel reads it for the family's
-    ''' grids); the manifold and pump families carry names in words.
+    ''' grids); the product families, shipped and in the template, carry names in words.
     ''' </summary>
     <TestMethod()> Public Sub PipeAndManifoldFamilies_HaveTheirLibrarysCategory()
         Dim categories = {VelmeMex.Products.Categories.RigidPipes, VelmeMex.Products.Categories.FlexiblePipes, VelmeMex.Products.Categories.FlexibleDucts,
@@ -210,10 +210,10 @@ Imports VelmeMex.Piping.Elements
                 Assert.AreEqual(c, VelmeMex.Products.Manager.Instance.GetModelTableCategory(t), t.Name)
             Next
         Next
-        ' The manifold and pump families, shipped and in the template, are named in words, not after their files.
-        Dim families = {VelmeMex.Products.Categories.ApartmentManifolds, VelmeMex.Products.Categories.BoilerRoomManifolds, VelmeMex.Products.Categories.CustomMadeManifolds, VelmeMex.Products.Categories.CirculatorPumps}.
-            SelectMany(Function(c) VelmeMex.Products.Manager.Instance.GetCachedLibrary(c, VelmeMex.Libraries.LibraryType.VelmeMex).Tables).Concat(prjh.Manifolds).Concat(prjh.Pumps).ToList
-        Assert.IsTrue(families.Count > 9 AndAlso families.All(Function(t) Not t.Name.Contains("_")), String.Join(", ", families.Select(Function(t) t.Name)))
+        ' The product families, shipped and in the template, are named in words, not after their files (air_diffusers, burners ...).
+        Dim families = VelmeMex.Products.Manager.Instance.ProductCategories.SelectMany(Function(c) VelmeMex.Products.Manager.Instance.GetCachedLibrary(c, VelmeMex.Libraries.LibraryType.VelmeMex).Tables.
+            Concat(If(prjh.GetProductTables(c), {}))).ToList
+        Assert.IsTrue(families.Count > 40 AndAlso families.All(Function(t) Char.IsUpper(t.Name(0)) AndAlso Not t.Name.Contains("_")), String.Join(", ", families.Select(Function(t) t.Name)))
     End Sub
 
 End Class
