@@ -134,11 +134,13 @@ Namespace Sketches
 
 #Region " Legends and stamp "
         ''' <summary>
-        ''' The electrical legend of a floor: its title and, one row each, the boards of the
-        ''' project whose symbols are on the floor, under the legend's top-left corner. None while
-        ''' the floor's Show legend is off, as the floor's stamp follows its Show stamp.
+        ''' The electrical legend of a floor: its title and, one row each, the symbols on the
+        ''' floor, under the legend's top-left corner. None while the floor's Show legend is off,
+        ''' as the floor's stamp follows its Show stamp. The legend targets the symbols, as
+        ''' GetLegendsToResketch (ElectricalTools) reads its TargetNodes.
         ''' </summary>
         Public Shared Function Get_ElectricalLegendSketch(d As vdDocument, fl As Architectural.Elements.FloorLegend, selected As Boolean, sketchType As Sketcher2D.SketchType) As Sketch
+            If Not fl.TargetNodes.Contains(GetType(eSymbol)) Then fl.TargetNodes.Add(GetType(eSymbol))
             If Not fl.Floor.LegendVisible Then Return Nothing
             Dim color As Color = Sketcher2D.GetProperPenColor2D(selected, sketchType)
             Dim figs As New List(Of vdFigure)

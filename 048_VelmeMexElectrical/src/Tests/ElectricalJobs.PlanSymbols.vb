@@ -69,6 +69,18 @@ Namespace Tests
             floor.LegendVisible = False
         End Sub
 
+        ''' <summary>A placed socket is listed in its floor's shown legend, which stands where a new floor puts its legend.</summary>
+        <TestMethod()> Public Sub ShownFloorLegendListsThePlacedSymbolAtTheFloorsLegendPoint()
+            Dim floor = PlanProject.Building.ActiveFloor
+            floor.LegendVisible = True
+            ClickToolAt("SocketsTool", New Point(5, 5, 0))
+            Dim pnl = CType(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
+            Dim texts = pnl.ActiveFloorSketch.Sketches.Where(Function(sk) sk.Element Is floor.Legend).SelectMany(Function(sk) sk.Figures).OfType(Of VectorDraw.Professional.vdFigures.vdText).ToList
+            floor.LegendVisible = False
+            CollectionAssert.Contains(texts.Select(Function(t) t.TextString).ToList, PlanProject.Building.Elements.OfType(Of eSymbol).Last.ToString)
+            Assert.IsTrue(New Point(texts(0).InsertionPoint).Equals2D(New Architectural.Elements.Floor("", 0, PlanProject.Building).Legend.TopLeft))
+        End Sub
+
         <TestMethod()> Public Sub CableToolsetOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
