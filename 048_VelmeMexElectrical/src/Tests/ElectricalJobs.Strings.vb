@@ -62,6 +62,8 @@ Namespace Tests
                     Assert.IsTrue(ComponentModel.TypeDescriptor.GetProperties(cables.Grid.SelectedObject).Cast(Of ComponentModel.PropertyDescriptor).All(Function(p) strings.ContainsValue(p.DisplayName)), n.Text)
                 Next
             End Using
+            ' Every shipped cable type says in its Application row what it is for.
+            Assert.IsFalse(Cables.SharedLib().GetAllCableTypes.Any(Function(t) t.Application = "English Application"))
         End Sub
     End Class
 End Namespace
