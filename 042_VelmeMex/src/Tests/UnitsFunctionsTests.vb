@@ -6,6 +6,13 @@ Namespace Applications.WindowsForms.Tests
 <TestClass>
 Public Class UnitsFunctionsTests
 
+    <ClassInitialize>
+    Public Shared Sub Initialize(tc As TestContext)
+        Dim app As New ErrorReporting.Tests.ErrorReportingTestApplication()
+        VelmeMex.Applications.Application.SetInstance(app)
+        app.Initialize()
+    End Sub
+
     ''' <summary>
     ''' The settings panels' unit labels keep the designer text "xxx" until the project's units are
     ''' put in: their names (labelUnitTemperature1, labelUnitAirFlowRate2) tell the category, also
@@ -30,6 +37,18 @@ Public Class UnitsFunctionsTests
             UnitsFunctions.ChangeUnitLabelsToProjectUnits(units, panel)
             Assert.AreEqual("°F", temperature.Text)
             Assert.AreEqual("Pa/m", airFriction.Text)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The units panel's symbol labels read like units ("W" of weight, "cm" of heat capacity) but
+    ''' keep the designer's symbols under imperial units too.
+    ''' </summary>
+    <TestMethod>
+    Public Sub ChangeUnitLabelsToProjectUnits_UnitsPanelKeepsItsSymbols()
+        Using panel As New pnlUnits(New VelmeMex.Units With {.UnitSystem = 1})
+            Assert.AreEqual("W", panel.Controls.Find("labelSymbol6", True).Single().Text)
+            Assert.AreEqual("cm", panel.Controls.Find("labelSymbol21", True).Single().Text)
         End Using
     End Sub
 

@@ -46,14 +46,15 @@ Public Module UnitsFunctions
     ''' Each label in the container (at any depth) whose name tells a category (see CategoryOfLabel),
     ''' or else whose text is a unit, gets the project's unit of that category, keeping the brackets
     ''' when it had them. The name goes first: the designers leave such labels "xxx", and some
-    ''' texts are units of two categories ("Pa/m" of FrictionLoss and AirFrictionLoss).
+    ''' texts are units of two categories ("Pa/m" of FrictionLoss and AirFrictionLoss). Labels named
+    ''' labelSymbol... hold a quantity's symbol ("W" of weight, "cm"), not a unit, and stay as they are.
     ''' </summary>
     Public Sub ChangeUnitLabelsToProjectUnits(units As VelmeMex.Units, container As Control)
         If units Is Nothing OrElse container Is Nothing Then Return
         Dim plain = units.GetUnitDescriptions(False)
         Dim bracketed = units.GetUnitDescriptions(True)
         For Each c As Control In container.Controls
-            If TypeOf c Is Label Then
+            If TypeOf c Is Label AndAlso Not c.Name.StartsWith("labelSymbol", StringComparison.OrdinalIgnoreCase) Then
                 Dim text = c.Text.Trim()
                 Dim category = CategoryOfLabel(c.Name)
                 If category <> -1 OrElse (text <> "" AndAlso UnitCategoryByDescription.TryGetValue(text, category)) Then
