@@ -7,7 +7,8 @@ Imports VelmeMex.Architectural.Elements
 Public Module DIN4701
 
     ''' <summary>
-    ''' The temperature difference Δθ [K] across a surface of a room: the room's design indoor
+    ''' The temperature difference Δθ, in the project's temperature unit (K or °F; convert it to
+    ''' unit 2301 to compute in W), across a surface of a room: the room's design indoor
     ''' temperature minus the temperature on the other side, which is the outside air (θe), the
     ''' ground (θg), an unheated space (θu) or the adjacent heated room at its own temperature.
     ''' A surface to a heated space at the same temperature, or of no heating type, gives 0.

@@ -450,7 +450,7 @@ Public Class Room
         Dim q_inf = Me.DIN_4701_Q_INF()
         Dim q_v = Me.DIN_4701_Q_V()
 
-        designLoad = q_t + q_inf + q_v
+        designLoad = UnitConverter.Convert(q_t + q_inf + q_v, 101, Me.Units.Unit_Power)
         ' The correction factor applies only to the stored design load. QN_4701 and the
         ' DIN4701_* display properties leave it out, so they differ from QN whenever the
         ' factor is not 1. The DIN path never fills PhiTI, PhiVI or PhiRHi, which stay at the
@@ -462,13 +462,12 @@ Public Class Room
     Public ReadOnly Property QN_4701 As Decimal
         Get
             ' Sums transmission, infiltration and ventilation in Decimal without the project
-            ' correction factor. The result is in unit 101 and is not converted to the project
-            ' power unit.
+            ' correction factor. The sum in unit 101 is converted to the project power unit.
             Dim q_t = CDec(Me.DIN_4701_Q_T)
             Dim q_inf = CDec(Me.DIN_4701_Q_INF())
             Dim q_v = CDec(Me.DIN_4701_Q_V())
             Dim q = Decimal.Add(Decimal.Add(q_t, q_inf), q_v)
-            Return q
+            Return CDec(UnitConverter.Convert(q, 101, Me.Units.Unit_Power))
         End Get
     End Property
     Private _QN_4701Schema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "QN", "N" & 0, Decimal.MinValue, Decimal.MaxValue, 1, "", "", False, "", SchemaInfo.PropType.Computed, False, "")
@@ -491,14 +490,14 @@ Public Class Room
 
         Dim participating = Me.ArchRoom.Surfaces.Where(Function(sf) types.Contains(sf.HeatingType)).ToList
         For Each sf In participating
-            ' Area and U are converted to units 2101 and 1301 before multiplying, so the
+            ' Area, U and Δθ are converted to units 2101, 1301 and 2301 before multiplying, so the
             ' product does not depend on the project's display units. Example: 10 · 0.5 · 25 K
             ' = 125. Only surfaces whose heating type takes part in the calculation are
             ' summed; with none the result is 0.
             Dim AFm2 = Me.Units.Convert(CDbl(sf.Area), 2101)
             Dim U_Wper_m2K = Me.Units.Convert(sf.U, 1301)
             Dim dt As Decimal = DIN4701.GetSurfaceDT(Me.Project, sf)
-            sum += AFm2 * U_Wper_m2K * CDbl(dt)
+            sum += AFm2 * U_Wper_m2K * Me.Units.Convert(CDbl(dt), 2301)
         Next
         Return sum
 
@@ -583,7 +582,7 @@ Public Class Room
         ' all opening surfaces is scaled by HK and RK. With no openings the result is 0. Since
         ' HK and RK start at 0 in the parameterless constructor, infiltration stays 0 until
         ' they are set.
-        Return 0.34 * Me.DIN4701_HK * Me.DIN4701_RK * sum * (Me.Thita_I - Me.Heating.THITA_e)
+        Return 0.34 * Me.DIN4701_HK * Me.DIN4701_RK * sum * Me.Units.Convert(Me.Thita_I - Me.Heating.THITA_e, 2301)
     End Function
 
     Public ReadOnly Property DIN4701_QV As Double
@@ -597,7 +596,7 @@ Public Class Room
     Private Function DIN_4701_Q_V() As Double
         ' Minimum air change loss: 0.34 · V · n,min · (θi − θe). Example: V = 50, n,min = 0.5
         ' and Δθ = 25 give 212.5.
-        Return 0.34 * Me.ArchRoom.Volume * Me.n_min * (Me.Thita_I - Me.Heating.THITA_e)
+        Return 0.34 * Me.Units.Convert(Me.ArchRoom.Volume, 2201) * Me.n_min * Me.Units.Convert(Me.Thita_I - Me.Heating.THITA_e, 2301)
     End Function
 
     Private Function DIN_4701_Q_T() As Double
@@ -613,9 +612,10 @@ Public Class Room
             'D-Faktor
             Dim Df As Double = 0
             ' Df = Q0 / (ΣA · (θi − θe)). A room with no surfaces keeps Df = 0, which lands in
-            ' the lowest ZD band. Example: Q0 = 1000, ΣA = 80 and Δθ = 25 give Df = 0.5.
-            If Me.Envelope > 0 Then Df = Me.DIN_4701_Q0 / (Me.Envelope * (Me.Thita_I - Me.Heating.THITA_e))
-            Return Df
+            ' the lowest ZD band. Example: Q0 = 1000, ΣA = 80 and Δθ = 25 give Df = 0.5. It is
+            ' computed in unit 1301 and shown in the project's unit; the ZD bands read it in 1301.
+            If Me.Envelope > 0 Then Df = Me.DIN_4701_Q0 / (Me.Units.Convert(Me.Envelope, 2101) * Me.Units.Convert(Me.Thita_I - Me.Heating.THITA_e, 2301))
+            Return UnitConverter.Convert(Df, 1301, Me.Units.Unit_ThermalTransmittance)
         End Get
     End Property
     Private _DIN4701_D_factorSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "D", "N2", Decimal.MinValue, Decimal.MaxValue, 1, "", "", False, "", SchemaInfo.PropType.Computed, False, "")
@@ -642,7 +642,7 @@ Public Class Room
     Private ReadOnly Property DIN4701_ZD_calculated As Double
         Get
             Dim zd As Double = 0
-            Dim Df As Double = Me.DIN4701_D_factor
+            Dim Df As Double = Me.Units.Convert(Me.DIN4701_D_factor, 1301)
             ' The bands are Df ≤ 0.29, 0.29 < Df ≤ 0.69, 0.69 < Df ≤ 1.49 and Df > 1.49.
             ' Continuous operation always gives 7. Intermittent 9–12 hours gives 20 in the
             ' lowest band and 15 in the others. Any other operation mode gives 30, 25, 20 and

@@ -83,6 +83,38 @@ Public Class SimpleScenarios
 
     End Sub
 
+    <TestMethod()> Public Sub DIN4701HeatLoadInImperialUnits()
+
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.Click({0, 0},
+                                                      {10, 0})
+        Call Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+        Call Abbreviations.ClickRediscoverSurfacesTool()
+
+        Dim r As Room = prjh.Rooms.Single()
+        r.n_min = 0.5
+        prjh.HeatingSettings.HeatLossStandard = CentralHeating.HeatLoadCalculationStandard.DIN4701
+        ' 1 W is 3.412 Btu/h and 1 W/(m²·K) is 0.1761 Btu/(h·ft²·°F).
+        Try
+            Call r.CalculateHeatLoad()
+            Dim qn As Double = r.QN, qn4701 As Double = r.QN_4701, d As Double = r.DIN4701_D_factor
+            prjh.Units.UnitSystem = 1
+            Call r.CalculateHeatLoad()
+            Assert.AreEqual(qn * 3.412, r.QN, 3.5)
+            Assert.AreEqual(qn4701 * 3.412, r.QN_4701, 3.5)
+            Assert.AreEqual(d * 0.1761, r.DIN4701_D_factor, 0.001)
+        Finally
+            prjh.Units.UnitSystem = 0
+            prjh.HeatingSettings.HeatLossStandard = CentralHeating.HeatLoadCalculationStandard.EN12831
+        End Try
+
+    End Sub
+
     <TestMethod()> Public Sub OneWall()
 
         Call Architectural.Tests.Abbreviations.ClickWallTool()
