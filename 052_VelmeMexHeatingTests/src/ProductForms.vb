@@ -52,6 +52,29 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlHeatingModels_GridHeadings()
+        ' Every heating family's models grid heads each column its table lists, but the button columns
+        ' and the pump's "kg": the resource build drops GridModels_kg as a duplicate of GridModels_KG
+        ' (MSB3568, names differ only in case), so PumpTable's key cannot be given in the strings.
+        Dim blank As New List(Of String)
+        Dim cats = Manager.Instance.ProductCategories.Union(VelmeMex.Heating.Products.ManagerHeating.ProductCategoriesGroups.Values.SelectMany(Function(l) l)).ToArray
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts(cats, "")
+            Dim seen As New HashSet(Of String)
+            For Each nd In VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).Where(Function(n) TypeOf n.Tag Is ModelTable)
+                Dim cols = CType(nd.Tag, ModelTable).ModelVisibleProperties.Where(Function(c) Not c.StartsWith("UNBOUND_") AndAlso c <> "kg").ToList
+                If Not seen.Add(String.Join("|", cols)) Then Continue For
+                pnl.MyTree.SelectedNode = nd
+                ' The table's models panel is brought to the front of the models tab.
+                Dim grid = CType(pnl.Controls.Find("tabModels", True)(0).Controls(0).Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                For Each c In cols
+                    If grid.DisplayLayout.Bands(0).Columns(c).Header.Caption.Split({vbNewLine}, StringSplitOptions.None)(0).Trim = "" Then blank.Add(nd.Tag.GetType.Name & " " & c)
+                Next
+            Next
+        End Using
+        Assert.AreEqual("", String.Join(", ", blank.Distinct))
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub
