@@ -53,15 +53,13 @@ Public Class ProductForms
 
     <TestMethod()>
     Public Sub pnlHeatingModels_GridHeadings()
-        ' Every heating family's models grid heads each column its table lists, but the button columns
-        ' and the pump's "kg": the resource build drops GridModels_kg as a duplicate of GridModels_KG
-        ' (MSB3568, names differ only in case), so PumpTable's key cannot be given in the strings.
+        ' Every heating family's models grid heads each column its table lists, but the button columns.
         Dim blank As New List(Of String)
         Dim cats = Manager.Instance.ProductCategories.Union(VelmeMex.Heating.Products.ManagerHeating.ProductCategoriesGroups.Values.SelectMany(Function(l) l)).ToArray
         Using pnl As New VelmeMex.Products.UI.pnlLibProducts(cats, "")
             Dim seen As New HashSet(Of String)
             For Each nd In VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).Where(Function(n) TypeOf n.Tag Is ModelTable)
-                Dim cols = CType(nd.Tag, ModelTable).ModelVisibleProperties.Where(Function(c) Not c.StartsWith("UNBOUND_") AndAlso c <> "kg").ToList
+                Dim cols = CType(nd.Tag, ModelTable).ModelVisibleProperties.Where(Function(c) Not c.StartsWith("UNBOUND_")).ToList
                 If Not seen.Add(String.Join("|", cols)) Then Continue For
                 pnl.MyTree.SelectedNode = nd
                 ' The table's models panel is brought to the front of the models tab.

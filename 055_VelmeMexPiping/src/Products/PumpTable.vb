@@ -181,9 +181,9 @@ Namespace Products
                     Case Types.FirePump
                         ' Inserts after the first three base columns, so the base list needs at
                         ' least three entries or InsertRange throws.
-                        res.InsertRange(3, {"ImpellerDiameter", "MainPump_kW", "MainPump_HP", "Port1.DNViewValue", "Port1.DNViewUnits", "Port2.DNViewValue", "Port2.DNViewUnits", "DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "kg"})
+                        res.InsertRange(3, {"ImpellerDiameter", "MainPump_kW", "MainPump_HP", "Port1.DNViewValue", "Port1.DNViewUnits", "Port2.DNViewValue", "Port2.DNViewUnits", "DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "KG"})
                     Case Else
-                        res.InsertRange(3, {"Port1.DNViewValue", "Port1.DNViewUnits", "DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "kg", "BOX_W", "BOX_H", "BOX_D", "MOTOR_CAPACITOR", "VOLTAGE", "FREQUENCY", "PHASES"})
+                        res.InsertRange(3, {"Port1.DNViewValue", "Port1.DNViewUnits", "DIM_L0", "DIM_L1", "DIM_L2", "DIM_L3", "DIM_L4", "KG", "BOX_W", "BOX_H", "BOX_D", "MOTOR_CAPACITOR", "VOLTAGE", "FREQUENCY", "PHASES"})
                 End Select
                 Return res
             End Get
