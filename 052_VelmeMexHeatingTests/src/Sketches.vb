@@ -89,6 +89,17 @@ Public Class Sketches
     End Sub
 
     <TestMethod()>
+    Public Sub Radiator_InARoom_IsSelectedByAClickOnTheUpperHalfOfItsSymbol()
+        Abbreviations.TestInitialize()
+        Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))
+        Dim radiator = Abbreviations.AddRadiator(0, 0)
+        Architectural.Tests.Abbreviations.ClickArrowTool()
+        ' The symbol is centred on Point, so a click a quarter of the depth to its upper side is on it.
+        Architectural.Tests.Abbreviations.Click(radiator.Point.Polar(Angle.DToR(-radiator.Angle) + Math.PI / 2, radiator.DepthU / 4))
+        Assert.AreSame(radiator, Architectural.Tests.Abbreviations.bld.ActiveFloor.Selection.Single)
+    End Sub
+
+    <TestMethod()>
     Public Sub HydronicNetworkTab_DrawsTheRadiatorsPipedToAManifold()
         Abbreviations.TestInitialize()
         Dim manifold = Abbreviations.AddManifold(0, 0)

@@ -952,13 +952,14 @@ Namespace Elements
         End Function
 
         ''' <summary>
-        ''' The model's outline (length by depth) turned about Point.
+        ''' The model's outline (length by depth) centred on Point and turned about it, as the
+        ''' model draws its symbol.
         ''' </summary>
         Protected Overridable Function GetElementBoundingBox() As Box
             Dim l = LengthU, d = DepthU
             Dim a = Geometry.Angle.DToR(-Angle)
-            Dim p1 = Point.Polar(a, -l / 2)
-            Dim p2 = Point.Polar(a, l / 2)
+            Dim p1 = Point.Polar(a, -l / 2).Polar(a + AngularUnits.HalfPI, d / 2)
+            Dim p2 = Point.Polar(a, l / 2).Polar(a + AngularUnits.HalfPI, d / 2)
             Dim p3 = p2.Polar(a - AngularUnits.HalfPI, d)
             Dim p4 = p1.Polar(a - AngularUnits.HalfPI, d)
             Return Box.FromPoints({p1, p2, p3, p4})
