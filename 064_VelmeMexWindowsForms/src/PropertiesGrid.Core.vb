@@ -157,8 +157,10 @@ Partial Public Class PropertiesGrid
     ''' <summary>
     ''' Replaces the properties shown. Hidden categories are cleared with them, and so is the
     ''' source: the new properties are shown once the caller sets the object they describe.
+    ''' An open edit is ended first, dropping what was typed, while its object is still bound.
     ''' </summary>
     Public Sub InitializeProperties(items As IEnumerable(Of PropData))
+        EndActiveEdit(False)
         _Source = Nothing
         _Items = New PropDataCollection
         _HiddenCategories.Clear()

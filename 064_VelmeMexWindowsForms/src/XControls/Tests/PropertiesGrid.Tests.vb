@@ -28,5 +28,29 @@ Namespace XControls.Tests
         Assert.AreEqual("new", obj.MyProperty)
     End Sub
 
+    ''' <summary>
+    ''' Properties replaced while a value is being edited (a floor added with its cell open): the
+    ''' edit ends on the object it was begun on, dropping what was typed, with no exception.
+    ''' </summary>
+    <TestMethod()> Public Sub PropertiesReplacedDuringAnEditDropIt()
+        Dim obj As New ObjWithProperty(Of String)("old")
+        Dim props = {New PropertiesGrid.PropData("MyProperty", False, "My property", eControlType:=PropertiesGrid.EditorTypes.Text)}
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Dock = DockStyle.Fill}
+        grid.InitializeProperties(props)
+        grid.Source = obj
+        Using form As New Form
+            form.Controls.Add(grid)
+            form.Show()
+            Application.DoEvents()
+            Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+            Dim node = CType(tree, System.Windows.Forms.TreeView).Nodes.Cast(Of TreeNode).Single(Function(n) CType(n.Tag, UltraTreeNode).Key = "MyProperty")
+            GetType(System.Windows.Forms.TreeView).GetMethod("OnNodeMouseClick", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(tree, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, node.Bounds.Right - 2, node.Bounds.Top + 2)})
+            tree.Controls.OfType(Of TextBox).Single().Text = "new"
+            grid.InitializeProperties(props)
+            Assert.IsFalse(grid.IsInEdit)
+        End Using
+        Assert.AreEqual("old", obj.MyProperty)
+    End Sub
+
 End Class
 End Namespace
