@@ -99,6 +99,14 @@ Namespace Tests
             Assert.AreSame(board, CType(tool.Toolset.GetTool("CableLinePinakas"), Combobox).Value)
         End Sub
 
+        ''' <summary>The architectural Symbol tool after the Sockets tool: its symbol button does not meet the sockets' symbol combo on the ribbon (the update threw), and it places its symbol.</summary>
+        <TestMethod()> Public Sub ArchitecturalSymbolToolAfterTheSocketsToolPlacesItsSymbol()
+            ClickToolAt("SocketsTool", New Point(5, 1, 0))
+            Dim before = PlanProject.Building.Elements.OfType(Of Architectural.Elements.Symbol).Count
+            ClickToolAt("SymbolTool", New Point(6, 1, 0))
+            Assert.AreEqual(before + 1, PlanProject.Building.Elements.OfType(Of Architectural.Elements.Symbol).Count)
+        End Sub
+
         <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))

@@ -108,12 +108,13 @@ Namespace Tools
 
         ''' <summary>
         ''' The ribbon group of the symbol settings; filled from the symbol given (editing) or
-        ''' from the tool's own settings (placing).
+        ''' from the tool's own settings (placing). Its keys are its own: the ribbon keeps one tool
+        ''' a key, and the architectural symbol tool has a button "SelectedSymbol" in "GroupSymbol".
         ''' </summary>
         Private Function SymbolGroup(symbol As eSymbol) As RibbonGroup
-            Dim grp As New RibbonGroup("GroupSymbol", If(Category.HasValue, Libraries.SymbolGroup.ToolName(Category.Value), _Name))
+            Dim grp As New RibbonGroup("GroupElectricalSymbol", If(Category.HasValue, Libraries.SymbolGroup.ToolName(Category.Value), _Name))
             Dim symbolItems = GroupSymbols.Select(Function(x) New ComboboxItem(x, x.Name)).ToList
-            Dim cbSymbols As New Combobox("SelectedSymbol", Combobox.ComboboxStyle.DropDownList, symbolItems, 200)
+            Dim cbSymbols As New Combobox("ElectricalSymbol", Combobox.ComboboxStyle.DropDownList, symbolItems, 200)
             cbSymbols.Value = If(symbol IsNot Nothing, symbol.LibSymbol, _SelectedSymbol)
             grp.AddTool(cbSymbols)
 
@@ -152,7 +153,7 @@ Namespace Tools
             _Toolset.UpdateToolState(toolkey, e)
             Dim value = _Toolset.GetToolValue(toolkey, e)
             Select Case toolkey.ToLowerInvariant
-                Case "selectedsymbol"
+                Case "electricalsymbol"
                     Dim s = TryCast(If(TypeOf value Is ComboboxItem, DirectCast(value, ComboboxItem).Value, value), Libraries.Symbol)
                     If s IsNot Nothing Then _SelectedSymbol = s
                 Case "symbolpinakas"
@@ -177,7 +178,7 @@ Namespace Tools
             If TypeOf value Is ComboboxItem Then value = DirectCast(value, ComboboxItem).Value
             Dim key = toolKey.ToLowerInvariant
             Select Case True
-                Case key = "selectedsymbol"
+                Case key = "electricalsymbol"
                     Dim s = TryCast(value, Libraries.Symbol)
                     If s IsNot Nothing AndAlso s IsNot symbol.LibSymbol Then changes.Add(New UndoableChange(symbol, NameOf(symbol.LibSymbol), s, symbol.LibSymbol))
                 Case key.EndsWith("pinakas")
@@ -204,7 +205,7 @@ Namespace Tools
 
         Public ReadOnly Property CommandSet As List(Of String) Implements Architectural.Tools.ITool.CommandSet
             Get
-                Return New List(Of String) From {"selectedsymbol"}
+                Return New List(Of String) From {"electricalsymbol"}
             End Get
         End Property
 
@@ -244,7 +245,7 @@ Namespace Tools
         Public Sub Action(cmd As String, arg As Object) Implements Architectural.Tools.ITool.Action
             If _Equipment IsNot Nothing Then _Equipment.Action(cmd, arg) : Return
             Select Case cmd.ToLowerInvariant
-                Case "selectedsymbol"
+                Case "electricalsymbol"
                     Dim s = TryCast(arg, Libraries.Symbol)
                     If s IsNot Nothing Then _SelectedSymbol = s
             End Select
