@@ -1090,7 +1090,7 @@ namespace Infragistics.Win.UltraWinToolbars
             else BuildNow();
         }
 
-        static readonly System.Reflection.MethodInfo DismissDropDown = typeof(ToolStripDropDown).GetMethod("Dismiss", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance, null, new[] { typeof(ToolStripDropDownCloseReason) }, null);
+        static readonly System.Reflection.MethodInfo Dismiss = typeof(ToolStrip).GetMethod("Dismiss", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance, null, new[] { typeof(ToolStripDropDownCloseReason) }, null);
 
         /// <summary>Puts the manager's tools on screen as tool strips.</summary>
         public void BuildNow()
@@ -1098,10 +1098,14 @@ namespace Infragistics.Win.UltraWinToolbars
             if (IsDisposed) return;
             SuspendLayout();
             // An overflow open on a strip (a pick in its combo changed the tools) closes first, as a
-            // click elsewhere closes it (Mono's internal Dismiss): disposed open, it stayed the strip
-            // that takes the keys and clicks, and the next click failed on it.
+            // click elsewhere closes it, and a strip its overflow handed the keys to (closed with
+            // Escape) lets them go (Mono's internal Dismiss): disposed open or holding them, it stayed
+            // the strip that takes the keys and clicks, and the next click failed on it.
             foreach (var ts in Controls.OfType<ToolStrip>().Concat(Controls.OfType<TabControl>().SelectMany(t => t.TabPages.Cast<TabPage>()).SelectMany(p => p.Controls.OfType<ToolStrip>())))
-                if (ts.OverflowButton.Pressed) DismissDropDown?.Invoke(ts.OverflowButton.DropDown, new object[] { ToolStripDropDownCloseReason.AppClicked });
+            {
+                if (ts.OverflowButton.Pressed) Dismiss?.Invoke(ts.OverflowButton.DropDown, new object[] { ToolStripDropDownCloseReason.AppClicked });
+                Dismiss?.Invoke(ts, new object[] { ToolStripDropDownCloseReason.AppClicked });
+            }
             foreach (Control c in Controls.Cast<Control>().ToList()) { Controls.Remove(c); c.Dispose(); }
             int size = 0;
             var m = _manager;

@@ -209,7 +209,8 @@ namespace Infragistics.Win
         public object Tag { get; set; }
         public ValueListItem FindByDataValue(object dataValue)
         {
-            foreach (var i in ValueListItems) if (Equals(i.DataValue, dataValue) || (i.DataValue != null && dataValue != null && i.DataValue.ToString() == dataValue.ToString())) return i;
+            foreach (var i in ValueListItems) if (Equals(i.DataValue, dataValue)) return i;
+            foreach (var i in ValueListItems) if (i.DataValue != null && dataValue != null && i.DataValue.ToString() == dataValue.ToString()) return i;
             return null;
         }
         public ValueListItem FindByDisplayText(string text)

@@ -99,6 +99,24 @@ Namespace Tests
             Assert.AreSame(board, CType(tool.Toolset.GetTool("CableLinePinakas"), Combobox).Value)
         End Sub
 
+        ''' <summary>The ribbon's overflow closed with Escape hands the keys to its strip; a tool picked next builds the ribbon anew, and the disposed strip must not keep them (the next click on the plan read its handle and ended the program).</summary>
+        <TestMethod()> Public Sub OverflowClosedWithEscapeLeavesTheRibbonUsable()
+            VelmeMex.Applications.MainForms.FormsApplication.MainFormShown = True
+            frm.Show()
+            ClickToolAt("AnnotationTool", Nothing)
+            Application.DoEvents()
+            Dim ribbon = frm.Controls.OfType(Of Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea).Single(Function(a) a.Dock = DockStyle.Top).Controls.OfType(Of TabControl).Single
+            Dim strip = ribbon.SelectedTab.Controls.OfType(Of ToolStrip).Single
+            strip.OverflowButton.ShowDropDown()
+            ' Escape as the overflow takes it.
+            GetType(ToolStrip).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(strip.OverflowButton.DropDown, {Keys.Escape})
+            ClickToolAt("AnnotationTool", Nothing)
+            Application.DoEvents()
+            Dim capture = CType(GetType(Application).GetProperty("KeyboardCapture", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Static).GetValue(Nothing), Control)
+            frm.Hide()
+            Assert.IsFalse(capture IsNot Nothing AndAlso capture.IsDisposed)
+        End Sub
+
         <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))

@@ -28,5 +28,22 @@ Namespace XControls.Tests
         Assert.AreEqual("new", obj.MyProperty)
     End Sub
 
+    ''' <summary>
+    ''' A combo property shows the text of the item that is its value, also when the items'
+    ''' objects write the same text of their own (as rooms do).
+    ''' </summary>
+    <TestMethod()> Public Sub ComboShowsTheItemOfItsOwnValue()
+        Dim first As New ObjWithProperty(Of String)("Room 1"), second As New ObjWithProperty(Of String)("Room 2")
+        Dim obj As New ObjWithProperty(Of ObjWithProperty(Of String))(second)
+        Dim prop As New PropertiesGrid.PropData("MyProperty", False, "Room", eControlType:=PropertiesGrid.EditorTypes.Combobox)
+        prop.ComboBoxItems.Add(New XComboItem(first.MyProperty, first))
+        prop.ComboBoxItems.Add(New XComboItem(second.MyProperty, second))
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Dock = DockStyle.Fill}
+        grid.InitializeProperties({prop})
+        grid.Source = obj
+        Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+        Assert.AreEqual("Room 2", tree.GetNodeByKey("MyProperty").Cells("Value").Text)
+    End Sub
+
 End Class
 End Namespace
