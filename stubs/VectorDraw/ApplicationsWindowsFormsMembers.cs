@@ -194,8 +194,8 @@ namespace VectorDraw.Professional.ActionUtilities
         private static bool Interactive(vdDocument doc, string name) { return false; }
 
         public static bool ZoomE_Ex(vdDocument doc) { doc?.ZoomExtents(); return doc != null; }
-        public static bool ZoomIn_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(2); return doc != null; }
-        public static bool ZoomOut_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(0.5); return doc != null; }
+        public static bool ZoomIn_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(0.5); return doc != null; }
+        public static bool ZoomOut_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(2); return doc != null; }
         public static bool ZoomW_Ex(vdDocument doc) { return Interactive(doc, "ZoomW"); }
         public static bool ZoomP_Ex(vdDocument doc) { return Interactive(doc, "ZoomP"); }
         /// <summary>

@@ -47,7 +47,7 @@ namespace VectorDraw.Professional.vdObjects
             if (ViewSize <= 0) ViewSize = 10;
             Document?.ActionControl?.Invalidate();
         }
-        public void ZoomScale(double scale) { if (scale != 0) ViewSize /= scale; Document?.ActionControl?.Invalidate(); }
+        public void ZoomScale(double scale) { if (scale != 0) ViewSize *= scale; Document?.ActionControl?.Invalidate(); }
     }
 
     [Serializable]

@@ -212,6 +212,16 @@ Namespace Tests
             Assert.IsTrue(doc.vdDoc.Model.GetExtents().Width < 1000)
         End Sub
 
+        ''' <summary>The PV monthly output window shows the whole chart: its 1.1 margin after the fit widens the view.</summary>
+        <TestMethod()> Public Sub PVOutputWindowShowsTheWholeChart()
+            Using form As New UI.frmPVOutput(StringInAthens(New ElectricalProject("Job PV window", ElectricalStandard.HD384, "")))
+                form.Show()
+                Dim chart = form.vdChart
+                Dim extents = chart.ActiveDocument.Model.GetExtents()
+                Assert.IsTrue(chart.ActiveDocument.ActiveLayOut.ViewSize >= Math.Max(extents.Height, extents.Width * chart.Height / chart.Width))
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub UnassignedCableLineIsDescribedByItsName()
             Dim line As New CableLine(PlanProject.Building.ActiveFloor)
             Assert.AreEqual("Cable line", line("English"))
