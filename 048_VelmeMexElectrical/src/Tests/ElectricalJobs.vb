@@ -343,6 +343,26 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>A UPS's node data names its kind of incomer in words and offers the boards, its own selected; a pick stays after reselecting it.</summary>
+        <TestMethod()> Public Sub UPSNodeDataShowsItsIncomerAndBoard()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewPanels")
+            dist.Action("addups")
+            Dim ups = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject).UninterruptedPowerSources.Last
+            ups.Pinakas = board
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(board, dist.MyTree.Nodes)
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(ups, dist.MyTree.Nodes)
+            Dim nodeData = CType(dist.ActiveInterface, UI.pnlNodeData)
+            Assert.AreEqual("One MCCB, 3P, 25 kA, with thermomagnetic unit", nodeData.cbConnectionMethodMode.Text)
+            Assert.AreEqual(board.ShortName, nodeData.cbSourcePinakas.Text)
+            nodeData.cbConnectionMethodMode.SelectedIndex = nodeData.cbConnectionMethodMode.FindStringExact("One MCB, 4P, curve C, 16 kA")
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(board, dist.MyTree.Nodes)
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(ups, dist.MyTree.Nodes)
+            Assert.AreEqual(Source.SouceConnectionModes.OneMCB_4P_C_16KA, ups.ConnectionMode)
+            Assert.AreEqual("One MCB, 4P, curve C, 16 kA", nodeData.cbConnectionMethodMode.Text)
+        End Sub
+
         <TestMethod()> Public Sub InspectionProtocolOpensWithItsMeasurementForm()
             Dim panel = VelmeMex.Tests.TestBed.Current.mainForm.SetPanel(GetType(Installations.UI.pnlInspectionProtocol).Name).Result
             Assert.IsInstanceOfType(panel, GetType(Installations.UI.pnlInspectionProtocol))

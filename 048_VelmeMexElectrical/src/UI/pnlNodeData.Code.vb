@@ -117,6 +117,7 @@ Partial Public Class pnlNodeData
                 _Controls.SetDatasource(ActivePinakas, "Pinakes")
                 _Controls.SetDatasource(ActivePinakas, "Pinakas")
             End If
+            If _pnlDistribution.ActiveSource IsNot Nothing Then UpdateComboWithPinakes(_pnlDistribution.ActiveSource)
             If _pnlDistribution.ActiveSource IsNot Nothing Then _Controls.SetDatasource(_pnlDistribution.ActiveSource, "Source")
             If ActiveTransformer IsNot Nothing Then _Controls.SetDatasource(ActiveTransformer, "Trafo")
             If ActiveGenerator IsNot Nothing Then _Controls.SetDatasource(ActiveGenerator, "Generators")
