@@ -363,6 +363,21 @@ Namespace Tests
             Assert.AreEqual("One MCB, 4P, curve C, 16 kA", nodeData.cbConnectionMethodMode.Text)
         End Sub
 
+        ''' <summary>Picking a board in a UPS's Panel box makes its extra incomer there, with the shipped MCCB of its kind of incomer sized.</summary>
+        <TestMethod()> Public Sub UPSPanelPickMakesItsExtraIncomer()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewPanels")
+            dist.Action("addups")
+            Dim ups = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject).UninterruptedPowerSources.Last
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(ups, dist.MyTree.Nodes)
+            Dim nodeData = CType(dist.ActiveInterface, UI.pnlNodeData)
+            nodeData.cbSourcePinakas.SelectedIndex = nodeData.cbSourcePinakas.FindStringExact(board.ShortName)
+            Dim incomer = board.GetExtraIncomerCircuit(ups)
+            Assert.AreEqual(Libraries.Material.ProtectiveDeviceTypes.MCCB, incomer.Materials.Single.LibMaterial.ProtectiveDevice)
+            Assert.IsNotNull(incomer.Materials.Single.LibMaterialDetails)
+        End Sub
+
         <TestMethod()> Public Sub InspectionProtocolOpensWithItsMeasurementForm()
             Dim panel = VelmeMex.Tests.TestBed.Current.mainForm.SetPanel(GetType(Installations.UI.pnlInspectionProtocol).Name).Result
             Assert.IsInstanceOfType(panel, GetType(Installations.UI.pnlInspectionProtocol))
