@@ -247,6 +247,8 @@ namespace Infragistics.Win.UltraWinTabControl
                         if (at == i) continue;
                         if (at >= 0) TabPages.Remove(wanted[i]);
                         TabPages.Insert(i, wanted[i]);
+                        // A page fills the display area from the start, so that what it anchors follows the control.
+                        wanted[i].Bounds = DisplayRectangle;
                     }
                     ResumeLayout();
                 }

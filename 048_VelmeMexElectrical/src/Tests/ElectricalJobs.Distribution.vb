@@ -35,6 +35,19 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>The tripping-curve chart lies within the page that shows it, so that its zoom fits what is seen.</summary>
+        <TestMethod()> Public Sub TrippingCurveChartFitsItsPage()
+            Dim project As New ElectricalProject("Job curve chart", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            Using frm As New UI.frmTrippingCurve(circuit, circuit.OvercurrentMaterial, project.ElectricalSettings, 0)
+                frm.Show()
+                Dim page = frm.TabStrip.SelectedTab.TabPage
+                Assert.IsTrue(frm.VD.Width <= page.ClientSize.Width AndAlso frm.VD.Height <= page.ClientSize.Height, $"{frm.VD.Size} in {page.ClientSize}")
+            End Using
+        End Sub
+
         ''' <summary>
         ''' The absorbed power of a load group follows its circuits as soon as it is read: 2 kW at
         ''' cosφ 0.8 give 2 kW and 2.5 kVA. The generator totals only the essential loads it lists.
