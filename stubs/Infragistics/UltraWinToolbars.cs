@@ -295,6 +295,19 @@ namespace Infragistics.Win.UltraWinToolbars
     {
         public ControlContainerTool(string key) : base(key) { }
         internal override ToolBase CloneFor(object owner) { return this; }
+        Control _control;
+        /// <summary>The hosted control; focus entering it activates the tool (its edit), leaving it deactivates it.</summary>
+        public override Control Control
+        {
+            get { return _control; }
+            set
+            {
+                _control = value;
+                if (value == null) return;
+                value.Enter += (s, e) => ToolbarsManager?.RaiseAfterToolActivate(this, true);
+                value.Leave += (s, e) => ToolbarsManager?.RaiseAfterToolActivate(this, false);
+            }
+        }
     }
     public class PopupControlContainerTool : PopupToolBase
     {
@@ -1005,6 +1018,7 @@ namespace Infragistics.Win.UltraWinToolbars
         internal void RaiseToolClick(ToolBase tool) { ToolClick?.Invoke(this, new ToolClickEventArgs(tool, null)); }
         internal void StoreState(string key, bool value) { _states[key] = value; Changed(); }
         internal void RaiseListToolClick(ListTool tool, ListToolItem item) { ToolClick?.Invoke(this, new ToolClickEventArgs(tool, item)); }
+        internal void RaiseAfterToolActivate(ToolBase tool, bool active) { ActiveTool = active ? tool : null; (active ? AfterToolActivate : AfterToolDeactivate)?.Invoke(this, new ToolEventArgs(tool)); }
         internal void RaiseToolValueChanged(ToolBase tool) { ToolValueChanged?.Invoke(this, new ToolEventArgs(tool)); }
         internal void RaiseBeforeRibbonTabSelected(BeforeRibbonTabSelectedEventArgs e) { BeforeRibbonTabSelected?.Invoke(this, e); }
         internal void RaiseAfterRibbonTabSelected(RibbonTab tab) { AfterRibbonTabSelected?.Invoke(this, new RibbonTabEventArgs(tab)); Changed(); }
@@ -1181,7 +1195,7 @@ namespace Infragistics.Win.UltraWinToolbars
                     case LabelTool _:
                         item = new ToolStripLabel(t.CaptionResolved, ImageOf(t)); break;
                     case ControlContainerTool cc when cc.Control != null:
-                        item = new ToolStripControlHost(cc.Control); break;
+                        item = new ControlToolHost(cc.Control); break;
                     case PopupGalleryTool gt:
                         var gdd = new ToolStripDropDownButton(t.CaptionResolved, ImageOf(t));
                         foreach (var gi in gt.Items.Where(x => x.Visible))
@@ -1209,6 +1223,13 @@ namespace Infragistics.Win.UltraWinToolbars
                 item.Tag = t;
                 items.Add(item);
             }
+        }
+
+        /// <summary>Hosts a tool's control at its own size: Mono's panel reports no preferred height for the left and right docked parts of the tools' controls.</summary>
+        class ControlToolHost : ToolStripControlHost
+        {
+            public ControlToolHost(Control c) : base(c) { }
+            public override Size GetPreferredSize(Size constrainingSize) { return Control.Size; }
         }
 
         internal static void FillMenu(UltraToolbarsManager m, ToolStripItemCollection items, ToolsCollection tools)

@@ -137,6 +137,25 @@ Namespace Tests
             Assert.IsFalse(capture IsNot Nothing AndAlso capture.IsDisposed)
         End Sub
 
+        ''' <summary>A number box a tool hosts on the ribbon has its height (it had none), and while it is edited the ribbon says so, which keeps a Delete typed there from the plan.</summary>
+        <TestMethod()> Public Sub RibbonNumberBoxShowsAndIsEdited()
+            VelmeMex.Applications.MainForms.FormsApplication.MainFormShown = True
+            frm.Show()
+            ClickToolAt("SocketsTool", Nothing)
+            Application.DoEvents()
+            Dim ribbon = frm.Controls.OfType(Of Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea).Single(Function(a) a.Dock = DockStyle.Top).Controls.OfType(Of TabControl).Single
+            Dim strip = ribbon.SelectedTab.Controls.OfType(Of ToolStrip).Single
+            strip.OverflowButton.ShowDropDown()
+            Dim host = CType(strip.Items("SymbolScale"), ToolStripControlHost)
+            host.Control.Controls.OfType(Of System.Windows.Forms.NumericUpDown).Single.Focus()
+            Application.DoEvents()
+            Dim wrapper = CType(GetType(VelmeMex.Applications.MainForms.frmProjectMain).GetProperty("_ToolWrapper", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).GetValue(frm), ToolsetWrapper)
+            Dim inEdit = wrapper.InEdit
+            frm.Hide()
+            Assert.IsTrue(host.Height > 0)
+            Assert.IsTrue(inEdit)
+        End Sub
+
         <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
