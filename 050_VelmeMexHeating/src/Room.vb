@@ -577,7 +577,7 @@ Public Class Room
     Private _DIN4701_RK As New TDouble(0, "", "N2", 0, Decimal.MaxValue, 0.01, "ROOM_RK", "", True, "", SchemaInfo.PropType.Standard, False, "")
 
     Private Function DIN_4701_Q_INF() As Double
-        Dim sum = Me.GetOpeningSurfaces.Sum(Function(os) os.GetAirSupply)
+        Dim sum = Me.Units.Convert(Me.GetOpeningSurfaces.Sum(Function(os) os.GetAirSupply), 801)
         ' 0.34 is the volumetric heat capacity of air in Wh/(m³·K). The summed air supply of
         ' all opening surfaces is scaled by HK and RK. With no openings the result is 0. Since
         ' HK and RK start at 0 in the parameterless constructor, infiltration stays 0 until

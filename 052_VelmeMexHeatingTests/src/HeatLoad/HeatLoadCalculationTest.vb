@@ -115,6 +115,31 @@ Public Class SimpleScenarios
 
     End Sub
 
+    <TestMethod()> Public Sub DIN4701InfiltrationInImperialUnits()
+
+        ' The window's perimeter is in the project's length unit: in feet it must still give the
+        ' metric infiltration, times 3.412 Btu/h per W.
+        Call Architectural.Tests.Abbreviations.ClickWallTool()
+        Call Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+        Call Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+        Call Architectural.Tests.Abbreviations.ClickWindowTool()
+        Call Architectural.Tests.Abbreviations.Click(5, 0.05)
+        Call Architectural.Tests.Abbreviations.ClickRoomTool()
+        Call Architectural.Tests.Abbreviations.Click(2.5, 2.5)
+        Call Abbreviations.ClickHeatLoadRibbonTab()
+
+        Dim r As Room = prjh.Rooms.Single()
+        Dim qinf As Double = r.DIN4701_QINF
+        prjh.Units.UnitSystem = 1
+        Try
+            Assert.IsTrue(qinf > 0)
+            Assert.AreEqual(qinf * 3.412, r.DIN4701_QINF, 0.01 * qinf)
+        Finally
+            prjh.Units.UnitSystem = 0
+        End Try
+
+    End Sub
+
     <TestMethod()> Public Sub OneWall()
 
         Call Architectural.Tests.Abbreviations.ClickWallTool()

@@ -102,6 +102,26 @@ Namespace HeatLoad
     AssertDoublesAreEqual(1180, room.HeatLoad, 0.001)
   End Sub
 
+  ''' <summary>
+  ''' Add surface gives the new surface its room before it asks for its heating type, so the room
+  ''' gets one user surface and a higher load. The heat load panel hands the ribbon's command to
+  ''' the room panel only while that is visible, and the test bed never shows the form, so the
+  ''' room panel gets it here.
+  ''' </summary>
+  <TestMethod()> Public Sub AddSurface_GivesTheRoomAUserSurface()
+    ClickRoomTool()
+    ClickBoxPoints(0, 0, 5, 5, True, True)
+    Dim room As Heating.Room = prjh.Rooms(Nothing, Nothing).Single
+    ClickHeatLoadRibbonTab()
+    SelectTreeNode("HeatLoadTree", Function(node) node.Tag Is bld.Rooms.Single)
+    prjh.CalculateHeatLoad()
+    Dim before As Double = room.HeatLoad
+
+    FocusedPanelTester.GetControl(Of Heating.UI.HeatLoad.pnlRoom)().Action("AddSurface")
+    Assert.AreEqual(AddedBy.User, room.Surfaces.Single.AddedBy)
+    Assert.IsTrue(room.HeatLoad > before, $"{room.HeatLoad} W, {before} W before")
+  End Sub
+
   <TestMethod()> Public Sub AddUserSurface_ThenUndo()
     Dim room As Heating.Room
     ClickRoomTool()

@@ -141,8 +141,8 @@ Partial Public Class pnlRoomSurfaces
             .ElementType = DefaultConstructionType(),
             .UserSpecifiedArea = DefaultUserSurfaceArea
         }
-        surface.HeatingType = Surface.GetHeatingType(surface)
         surface.SetRoomAndAngle(room.ArchRoom)
+        surface.HeatingType = Surface.GetHeatingType(surface)
 
         Dim cmd As New Command(SimpleLocalization.L("Add surface", "Προσθήκη επιφάνειας"), AddressOf AfterChange,
                                UndoableChange.AddToList(surface, CType(room.Surfaces, IList)))
