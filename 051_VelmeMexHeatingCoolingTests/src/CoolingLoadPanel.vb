@@ -403,6 +403,40 @@ Public Class CoolingLoadPanel
     End Sub
 
     <TestMethod>
+    Public Sub PsychrometricChartSettingsNode()
+        ' The node shows the project's chart settings, which the zone psychrometry chart is drawn from.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        SelectTreeNode("CoolingLoadTree", GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("PsychrometricChart")).Name)
+        Assert.AreSame(prjh.PsychrometryChartSettings, FocusedPanelTester.GetControls(Of PropertyGrid).Single.SelectedObject)
+    End Sub
+
+    <TestMethod>
+    Public Sub ZonePsychrometry_ChartFitsTheDrawing()
+        ' The tab shown on a form of its own, so that the panel loads and is laid out: the drawing's
+        ' view then holds the whole chart in the control's final shape.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Using f As New Form With {.Size = New Size(1270, 1000)}
+            Dim pnl As New VelmeMex.Heating.UI.CoolingLoad.pnlCoolingLoad(prjh) With {.Dock = DockStyle.Fill}
+            f.Controls.Add(pnl)
+            f.Show()
+            pnl.ReloadTree()
+            Dim tree = CType(pnl.Controls.Find("CoolingLoadTree", True).Single, TreeView)
+            tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodesFlattened(tree).First(Function(n) n.Name.EndsWith("#ZonePsychrometry"))
+            System.Windows.Forms.Application.DoEvents()
+            Dim vd = CType(pnl.Controls.Find("vd", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
+            Dim layout = vd.ActiveDocument.ActiveLayOut
+            Dim extents = layout.GetExtents
+            Assert.IsTrue(layout.ViewSize * vd.Width / vd.Height >= extents.Width AndAlso layout.ViewSize >= extents.Height, $"{vd.Width}x{vd.Height}: view {layout.ViewSize:N1}, chart {extents.Width:N1}x{extents.Height:N1}")
+        End Using
+    End Sub
+
+    <TestMethod>
     Public Sub RoomPeopleGrid_EditQuantity()
         ' An edited cell is committed as the user ends the edit; the panel rebinds its grid on
         ' AfterCellUpdate, which comes after the edit has ended.

@@ -73,6 +73,19 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlPumpModel_SpeedCurves()
+        ' The Pump tab of the circulator pumps draws the selected model's speed curves.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.CirculatorPumps}, "")
+            pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            Dim pump = CType(pnl.MyTree.SelectedNode.Tag, ModelTable).Models.First(Function(m) m.Name = "Circulator 25-40 180")
+            pnl.CurrentModel = pump
+            Dim pumpPanel = ControlTester.GetAllChildControlsFlattened(pnl).OfType(Of VelmeMex.Piping.Products.UI.pnlPumpModelSpecific).Single
+            Dim vd = ControlTester.GetAllChildControlsFlattened(pumpPanel).OfType(Of VectorDraw.Professional.Control.VectorDrawBaseControl).Single
+            Assert.IsFalse(vd.ActiveDocument.Model.Entities.GetBoundingBox.IsEmpty)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

@@ -90,6 +90,8 @@ Partial Public Class pnlCoolingLoad
                 Return New pnlProjectSchedules(_Project)
             Case NodeType.Shadings
                 Return New PropertyGrid With {.SelectedObject = _Project.LocalShadings}
+            Case NodeType.PsychrometricChart
+                Return New PropertyGrid With {.SelectedObject = _Project.PsychrometryChartSettings}
             Case NodeType.Flat
                 If flat IsNot Nothing Then Return New pnlFlat(_Project).WithFlat(flat)
             Case NodeType.ZonePeaks

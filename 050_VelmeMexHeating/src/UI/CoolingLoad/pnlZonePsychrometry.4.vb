@@ -125,6 +125,13 @@ Partial Public Class pnlZonePsychrometry
         RefreshPsychrometry()
     End Sub
 
+    ''' <summary>
+    ''' The chart is fitted again once the drawing control has its size.
+    ''' </summary>
+    Private Sub vd_SizeChanged(sender As Object, e As EventArgs) Handles vd.SizeChanged
+        vd.ActiveDocument?.ZoomExtents()
+    End Sub
+
     Private Sub pnlZonePsychrometry_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Visible Then
             _xControls.Update("")

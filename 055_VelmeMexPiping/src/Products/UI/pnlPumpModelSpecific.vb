@@ -3,7 +3,7 @@ Imports VelmeMex.Products.UI
 Namespace Products.UI
 
     ''' <summary>
-    ''' The pump model panel: the speed curves of the active pump model in a properties grid.
+    ''' The pump model panel: the speed curves of the active pump model, drawn as a chart.
     ''' </summary>
     Public Class pnlPumpModelSpecific
         Inherits UserControl
@@ -13,12 +13,15 @@ Namespace Products.UI
         Private ReadOnly _Language As String
         Private _Table As VelmeMex.Products.ModelTable
         Private _Model As VelmeMex.Products.Model
-        Private ReadOnly _Grid As New PropertyGrid With {.Dock = DockStyle.Fill}
+        Private ReadOnly vd As New VectorDraw.Professional.Control.VectorDrawBaseControl With {.Dock = DockStyle.Fill}
+        Private ReadOnly _doc As Drawings.Document
 
         Public Sub New(units As Units, language As String)
             _Units = units
             _Language = language
-            Controls.Add(_Grid)
+            Controls.Add(vd)
+            Applications.WindowsForms.VdInit.SetGlobalProperties(vd)
+            _doc = New Drawings.Document(vd)
         End Sub
 
         Public ReadOnly Property Title As String Implements IModelSpecificPanel.Title
@@ -60,7 +63,12 @@ Namespace Products.UI
 
         Public Shadows Sub Update() Implements IModelSpecificPanel.Update
             Dim pump = TryCast(_Model, PumpModel)
-            _Grid.SelectedObject = If(pump Is Nothing, Nothing, CObj(pump.Velocities))
+            vd.ActiveDocument.Model.Entities.EraseAll()
+            ' The model's curves are in m³/h and mWS, drawn as they are.
+            Dim pumpCurveChart As Drawings.Charts.Chart = If(pump Is Nothing, Nothing, Sketches.Pumps.GetPumpCurvesChart(pump, Applications.SimpleLocalization.L("Flow", "Παροχή") & " (G) m³/h", Applications.SimpleLocalization.L("Head", "Μανομετρικό") & " (Δp) mWS"))
+            If pumpCurveChart IsNot Nothing Then pumpCurveChart.Draw(_doc, Nothing)
+            vd.ActiveDocument.ZoomExtents()
+            vd.ActiveDocument.Redraw(True)
         End Sub
 
         Public Sub UpdateUnits(units As Units) Implements IModelSpecificPanel.UpdateUnits
