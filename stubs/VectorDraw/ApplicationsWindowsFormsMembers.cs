@@ -66,6 +66,10 @@ namespace VectorDraw.Professional.vdObjects
 
         /// <summary>The control the user draws on; none until a drawing control shows the document.</summary>
         public System.Windows.Forms.Control ActionControl { get; set; }
+        /// <summary>The view command waiting for the user's picks on the control: "Pan" or "ZoomW" (see Controls).</summary>
+        internal string ViewCommand;
+        /// <summary>The first corner picked for "ZoomW".</summary>
+        internal gPoint WindowCorner;
 
         /// <summary>Raised before a user action starts; a handler may cancel it.</summary>
         public event ActionStartEventHandler ActionStart;
@@ -90,16 +94,17 @@ namespace VectorDraw.Professional.vdObjects
 
     public partial class vdCommandAction
     {
-        /// <summary>The stand-in runs no interactive command, so there is none to cancel, undo or redo.</summary>
-        public bool Cancel() { return false; }
+        /// <summary>Ends the view command waiting for picks (pan, zoom window); false when none waits.</summary>
+        public bool Cancel() { bool waiting = _doc.ViewCommand != null; _doc.ViewCommand = null; return waiting; }
+        /// <summary>The stand-in keeps no command history, so there is none to undo or redo.</summary>
         public bool Undo(string what = "") { return false; }
         public bool Redo(string what = "") { return false; }
     }
 
     public partial class vdActionUtility
     {
-        /// <summary>Pan by picking two points: nobody picks here.</summary>
-        public StatusCode getUserPan() { return StatusCode.Cancel; }
+        /// <summary>Pan: a left drag on the drawing control moves the view until a right click ends it.</summary>
+        public StatusCode getUserPan() { _doc.ViewCommand = "Pan"; return StatusCode.Success; }
     }
 
     public partial class vdPrint
@@ -187,7 +192,8 @@ namespace VectorDraw.Professional.ActionUtilities
     /// <summary>
     /// The interactive commands of VectorDraw (draw, modify, dimension, 3-D views). Each waits for
     /// the user to pick on the drawing; the stand-in has no user there, so each returns false and
-    /// leaves the document unchanged. The zooms act on the active layout.
+    /// leaves the document unchanged. The zooms act on the active layout; zoom window takes the
+    /// next two picks on the drawing control (see Controls).
     /// </summary>
     public static class vdCommandAction
     {
@@ -196,8 +202,9 @@ namespace VectorDraw.Professional.ActionUtilities
         public static bool ZoomE_Ex(vdDocument doc) { doc?.ZoomExtents(); return doc != null; }
         public static bool ZoomIn_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(0.5); return doc != null; }
         public static bool ZoomOut_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(2); return doc != null; }
-        public static bool ZoomW_Ex(vdDocument doc) { return Interactive(doc, "ZoomW"); }
-        public static bool ZoomP_Ex(vdDocument doc) { return Interactive(doc, "ZoomP"); }
+        /// <summary>Zoom window: the next two left clicks on the drawing control are the window's corners.</summary>
+        public static bool ZoomW_Ex(vdDocument doc) { if (doc == null) return false; doc.ViewCommand = "ZoomW"; doc.WindowCorner = null; return true; }
+        public static bool ZoomP_Ex(vdDocument doc) { return doc != null && doc.ActiveLayOut.ZoomPrevious(); }
         /// <summary>
         /// Prints the active layout as its printer is set: the print dialog chooses the printer;
         /// "print to file" asks for a PDF file name and writes the PDF there. False when cancelled

@@ -297,8 +297,8 @@ namespace VectorDraw.Professional.vdObjects
         }
         /// <summary>Regenerates every figure: nothing is cached here.</summary>
         public void RegenAll() { }
-        /// <summary>Pan by picking two points: nobody picks here.</summary>
-        public bool Pan() { return false; }
+        /// <summary>Pan: a left drag on the drawing control moves the view until a right click or Cancel ends it.</summary>
+        public bool Pan() { _doc.ViewCommand = "Pan"; return true; }
     }
 
     public partial class vdActionUtility

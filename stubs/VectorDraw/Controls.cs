@@ -3,8 +3,9 @@
 // and VectorDraw.Professional.Components.vdDocumentComponent (a document without a control).
 // Plain WinForms controls holding a document. The drawing control paints the active layout's
 // figures through its view (FigurePainter), turns the mouse pixel into the drawing point of the
-// running action before it raises a mouse event, zooms on the wheel, pans on a middle drag and
-// shows the document's ToolTipText in a tooltip beside the cursor.
+// running action before it raises a mouse event, zooms on the wheel, pans on a middle drag (and a
+// left drag while Pan runs), takes the two picks of a zoom window and shows the document's
+// ToolTipText in a tooltip beside the cursor.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -130,7 +131,11 @@ namespace VectorDraw.Professional.Control
             Focus();
             SetCursorPoint(e.Location);
             bool c = false; vdMouseDown?.Invoke(e, ref c);
-            if (!c && e.Button == MouseButtons.Middle && _document != null && _document.OnActionStart("BaseAction_ActionPan")) _panFrom = e.Location;
+            if (!c && (e.Button == MouseButtons.Middle || e.Button == MouseButtons.Left && _document?.ViewCommand == "Pan") && _document != null && _document.OnActionStart("BaseAction_ActionPan"))
+            {
+                _document.ActiveLayOut.KeepView();
+                _panFrom = e.Location;
+            }
             if (!c) base.OnMouseDown(e);
             Invalidate();
         }
@@ -140,8 +145,20 @@ namespace VectorDraw.Professional.Control
             SetCursorPoint(e.Location);
             _panFrom = null;
             bool c = false; vdMouseUp?.Invoke(e, ref c);
+            // A right click ends the view command waiting for picks; a left click picks a zoom window corner.
+            if (!c && e.Button == MouseButtons.Right && _document != null) _document.ViewCommand = null;
+            if (!c && e.Button == MouseButtons.Left && _document?.ViewCommand == "ZoomW") PickWindowCorner();
             if (!c) base.OnMouseUp(e);
             Invalidate();
+        }
+
+        /// <summary>Keeps the first corner of a zoom window; the second zooms to the window the two span.</summary>
+        private void PickWindowCorner()
+        {
+            var p = _document.ActiveLayOut.ActiveAction.OrthoPoint;
+            if (_document.WindowCorner == null) { _document.WindowCorner = p; return; }
+            _document.ViewCommand = null;
+            _document.ZoomWindow(_document.WindowCorner, p);
         }
 
         protected override void OnMouseMove(MouseEventArgs e)
@@ -203,6 +220,7 @@ namespace VectorDraw.Professional.Control
             {
                 var at = layout.ActiveAction?.OrthoPoint ?? layout.ViewCenter;
                 double f = e.Delta > 0 ? 0.8 : 1.25;
+                layout.KeepView();
                 layout.ViewCenter = new gPoint(at.x + (layout.ViewCenter.x - at.x) * f, at.y + (layout.ViewCenter.y - at.y) * f, layout.ViewCenter.z);
                 layout.ViewSize *= f;
                 Invalidate();

@@ -34,6 +34,7 @@ namespace VectorDraw.Professional.vdObjects
         {
             var b = Entities.GetBoundingBox();
             if (b.IsEmpty) return;
+            KeepView();
             // The box as the view sees it, through the view's turn.
             var r = ViewRotation;
             b.TransformBy(r);
@@ -47,7 +48,19 @@ namespace VectorDraw.Professional.vdObjects
             if (ViewSize <= 0) ViewSize = 10;
             Document?.ActionControl?.Invalidate();
         }
-        public void ZoomScale(double scale) { if (scale != 0) ViewSize *= scale; Document?.ActionControl?.Invalidate(); }
+        public void ZoomScale(double scale) { KeepView(); if (scale != 0) ViewSize *= scale; Document?.ActionControl?.Invalidate(); }
+        private readonly Stack<Tuple<gPoint, double>> _views = new Stack<Tuple<gPoint, double>>();
+        /// <summary>Keeps the view a zoom or pan is about to replace, for ZoomPrevious.</summary>
+        internal void KeepView() { _views.Push(Tuple.Create(ViewCenter, ViewSize)); }
+        /// <summary>Goes back to the view the last zoom or pan replaced; false when there is none.</summary>
+        public bool ZoomPrevious()
+        {
+            if (_views.Count == 0) return false;
+            var v = _views.Pop();
+            ViewCenter = v.Item1; ViewSize = v.Item2;
+            Document?.ActionControl?.Invalidate();
+            return true;
+        }
     }
 
     [Serializable]
@@ -129,8 +142,12 @@ namespace VectorDraw.Professional.vdObjects
             b.TransformBy(r);
             var c = ActionControl;
             double aspect = c != null && c.Width > 0 && c.Height > 0 ? (double)c.Height / c.Width : 1;
+            // A window of no size (both picks on one point) leaves the view as it is.
+            double size = Math.Max(b.Height, b.Width * aspect);
+            if (size <= 0) return;
+            ActiveLayOut.KeepView();
             ActiveLayOut.ViewCenter = r.GetInvertion().Transform(b.MidPoint);
-            ActiveLayOut.ViewSize = Math.Max(b.Height, b.Width * aspect);
+            ActiveLayOut.ViewSize = size;
             Redraw(true);
         }
         /// <summary>Repaints the drawing control that shows the document.</summary>

@@ -322,6 +322,9 @@ namespace VectorDraw.Professional.vdObjects
     /// <summary>Asks the user to pick on screen; the stand-in has no one to pick, so nothing is picked.</summary>
     public partial class vdActionUtility
     {
+        private readonly vdDocument _doc;
+        internal vdActionUtility(vdDocument doc) { _doc = doc; }
+
         public StatusCode getUserEntity(ref vdFigure figure, ref gPoint pickPoint)
         {
             figure = null;
@@ -335,7 +338,7 @@ namespace VectorDraw.Professional.vdObjects
     public partial class vdDocument
     {
         public vdCommandAction CommandAction { get { return new vdCommandAction(this); } }
-        public vdActionUtility ActionUtility { get; } = new vdActionUtility();
+        public vdActionUtility ActionUtility { get { return new vdActionUtility(this); } }
 
         /// <summary>Empties the document, as New.</summary>
         public void ClearAll() { New(); }

@@ -265,13 +265,45 @@ Namespace Tests
             Assert.AreEqual("Cable line", line("English"))
         End Sub
 
-        ''' <summary>The plan's drawing control, moved over by the test.</summary>
+        ''' <summary>The plan's drawing control, moved over and clicked by the test.</summary>
         Private Class HoveredPlan
             Inherits VectorDraw.Professional.Control.VectorDrawBaseControl
             Public Sub Hover(x As Integer, y As Integer)
                 OnMouseMove(New MouseEventArgs(MouseButtons.None, 0, x, y, 0))
             End Sub
+            Public Sub Press(x As Integer, y As Integer)
+                OnMouseDown(New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+            End Sub
+            Public Sub Release(x As Integer, y As Integer)
+                OnMouseUp(New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+            End Sub
         End Class
+
+        ''' <summary>A drawing's Zoom window takes two picks (on one point it leaves the view), Zoom previous goes back to the view before it, and Pan moves the view by a left drag.</summary>
+        <TestMethod()> Public Sub DrawingZoomWindowPreviousAndPanFollowTheMouse()
+            Using host As New Form With {.ClientSize = New Drawing.Size(400, 400)}, plan As New HoveredPlan With {.Dock = DockStyle.Fill}
+                host.Controls.Add(plan)
+                host.Show()
+                Dim doc = plan.ActiveDocument
+                doc.ActiveLayOut.ViewSize = 400 ' a drawing unit a pixel, (0, 0) in the middle
+                Applications.WindowsForms.ToolsHandler.VDrawToolAction("ZoomWindow", doc)
+                plan.Release(100, 100)
+                plan.Release(100, 100)
+                Assert.AreEqual(400, doc.ActiveLayOut.ViewSize, 0.000001)
+                Applications.WindowsForms.ToolsHandler.VDrawToolAction("ZoomWindow", doc)
+                plan.Release(100, 100)
+                plan.Release(200, 200)
+                Assert.AreEqual(100, doc.ActiveLayOut.ViewSize, 0.000001)
+                Assert.AreEqual(-50, doc.ActiveLayOut.ViewCenter.x, 0.000001)
+                Applications.WindowsForms.ToolsHandler.VDrawToolAction("ZoomPrevious", doc)
+                Assert.AreEqual(400, doc.ActiveLayOut.ViewSize, 0.000001)
+                Applications.WindowsForms.ToolsHandler.VDrawToolAction("Pan", doc)
+                plan.Press(200, 200)
+                plan.Hover(250, 200)
+                plan.Release(250, 200)
+                Assert.AreEqual(-50, doc.ActiveLayOut.ViewCenter.x, 0.000001)
+            End Using
+        End Sub
 
         ''' <summary>The tooltip the tools set on the plan's document (a cable route's, hovered) shows over the plan, and goes when cleared.</summary>
         <TestMethod()> Public Sub PlanShowsTheDocumentsTooltip()
