@@ -882,7 +882,7 @@ Namespace Libraries
                     {"HAGER", HAGERImage},
                     {"LEGRAND", LEGRANDImage},
                     {"SCHNEIDER", SCHNEIDERImage},
-                    {"SCHRANK", SCHRACKImage},
+                    {"SCHRACK", SCHRACKImage},
                     {"SIEMENS", SIEMENSImage},
                     {"Bravotix", BravotixImage}
                 }

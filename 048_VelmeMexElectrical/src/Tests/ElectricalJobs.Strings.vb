@@ -65,5 +65,21 @@ Namespace Tests
             ' Every shipped cable type says in its Application row what it is for.
             Assert.IsFalse(Cables.SharedLib().GetAllCableTypes.Any(Function(t) t.Application = "English Application"))
         End Sub
+
+        ''' <summary>Libraries -> Switchgear materials heads each column of its category, subcategory, materials and sizes grids (but the makers' button columns and logo-headed columns).</summary>
+        <TestMethod()> Public Sub SwitchgearMaterialsGridsHeadTheirColumns()
+            Using pnl As New Libraries.UI.pnlLibSwitchgearMaterials, f As New Form
+                f.Controls.Add(pnl) : f.Show()
+                Dim mccb = SwitchgearMaterials.SharedLib.GetDefaultMaterial(Material.DefaultMaterials.MCCB_3P_TMU)
+                Dim blank As New List(Of String)
+                For Each item In New Object() {mccb.Category, mccb.SubCategory, mccb}
+                    pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(item, pnl.MyTree.Nodes)
+                    For Each grid In {"GridCategories", "GridSubCategories", "GridMaterials", "GridDetails"}.Select(Function(n) CType(pnl.Controls.Find(n, True)(0), Infragistics.Win.UltraWinGrid.UltraGrid))
+                        blank.AddRange(grid.DisplayLayout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Where(Function(c) Not c.Hidden AndAlso c.Style <> Infragistics.Win.UltraWinGrid.ColumnStyle.Button AndAlso c.Header.Appearance.Image Is Nothing AndAlso c.Header.Caption.Split({vbCrLf, vbLf}, StringSplitOptions.None)(0).Trim = "").Select(Function(c) grid.Name & "." & c.Key))
+                    Next
+                Next
+                Assert.AreEqual("", String.Join(", ", blank.Distinct))
+            End Using
+        End Sub
     End Class
 End Namespace

@@ -378,6 +378,45 @@ Namespace Tests
             Assert.IsNotNull(incomer.Materials.Single.LibMaterialDetails)
         End Sub
 
+        ''' <summary>The default transformer of a new MV board (630 kVA, 909 A) picked onto a board: Calculate project sizes its extra incomer there with the shipped 1,000 A MCCB.</summary>
+        <TestMethod()> Public Sub DefaultTransformerPanelPickSizesItsIncomer()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewPanels")
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(project.PPCNode, dist.MyTree.Nodes)
+            dist.Action("addpinakashv")
+            Dim trafo = project.PPCNode.GetTransformersRecursive.Last
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(trafo, dist.MyTree.Nodes)
+            Dim nodeData = CType(dist.ActiveInterface, UI.pnlNodeData)
+            nodeData.cbSourcePinakas.SelectedIndex = nodeData.cbSourcePinakas.FindStringExact(board.ShortName)
+            Using calculate As New UI.frmCalculateAndCheckProject(project.PPCNode, project.ElectricalSettings)
+                calculate.Show()
+                calculate.Start_Button.PerformClick()
+            End Using
+            Assert.AreEqual(1000.0, board.GetExtraIncomerCircuit(trafo).Materials.Single.LibMaterialDetails?.RatedValue)
+        End Sub
+
+        ''' <summary>A material clicked in Libraries -> Switchgear materials gives every brand's picture box its picture, the last ones (SIEMENS, Bravotix) too.</summary>
+        <TestMethod()> Public Sub SwitchgearMaterialClickShowsEveryBrandPicture()
+            Using pnl As New Libraries.UI.pnlLibSwitchgearMaterials, f As New Form
+                f.Controls.Add(pnl) : f.Show()
+                Dim mccb = SwitchgearMaterials.SharedLib.GetDefaultMaterial(Material.DefaultMaterials.MCCB_3P_TMU)
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(mccb, pnl.MyTree.Nodes)
+                Assert.IsNotNull(pnl.picSIEMENS.Image)
+                Assert.IsNotNull(pnl.picBravotix.Image)
+            End Using
+        End Sub
+
+        ''' <summary>Libraries -> Characteristics names each device of the MCB and MCCB groups in its tree.</summary>
+        <TestMethod()> Public Sub CharacteristicsLibraryNamesItsDevices()
+            Using pnl As New Libraries.UI.pnlLibCharacteristics, f As New Form
+                f.Controls.Add(pnl) : f.Show()
+                Dim devices = pnl.MyTree.Nodes.Cast(Of TreeNode).SelectMany(Function(g) g.Nodes.Cast(Of TreeNode))
+                Assert.AreEqual("", String.Join(", ", devices.Where(Function(n) n.Text = "").Select(Function(n) CType(n.Tag, CharacteristicDevice).In)))
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub InspectionProtocolOpensWithItsMeasurementForm()
             Dim panel = VelmeMex.Tests.TestBed.Current.mainForm.SetPanel(GetType(Installations.UI.pnlInspectionProtocol).Name).Result
             Assert.IsInstanceOfType(panel, GetType(Installations.UI.pnlInspectionProtocol))
