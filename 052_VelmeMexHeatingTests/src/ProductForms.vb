@@ -86,6 +86,17 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlAirDiffuserModel_TechnicalData()
+        ' The air diffusers' model tab is handed its table with the model, and lists the model's technical data.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.AirDiffusers}, "")
+            pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            pnl.CurrentModel = CType(pnl.MyTree.SelectedNode.Tag, ModelTable).Models.First
+            Dim diffuserPanel = ControlTester.GetAllChildControlsFlattened(pnl).OfType(Of VelmeMex.Heating.Products.UI.pnlAirDiffuserModelSpecific).Single
+            Assert.IsTrue(ControlTester.GetAllChildControlsFlattened(diffuserPanel).OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).First(Function(g) g.Name = "GridTechnicalData").Rows.Count > 0)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

@@ -306,6 +306,7 @@ Namespace UI
             Dim hasDrawing As Boolean = False
             If ActiveModelMainPanel IsNot Nothing Then ActiveModelMainPanel.UpdateSketch(vd, hasDrawing, _RenderMode, False, 6)
             For Each p As IModelSpecificPanel In SpecificPanels
+                p.CurrentModelTable = _currentTable
                 p.CurrentModel = model
                 p.Update()
             Next
