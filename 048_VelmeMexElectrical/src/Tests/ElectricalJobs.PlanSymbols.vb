@@ -148,6 +148,30 @@ Namespace Tests
             CollectionAssert.IsSubsetOf(board.AllCircuits.ToList, pg.Properties("Circuit").ComboBoxItems.Select(Function(i) i.Item).ToList)
         End Sub
 
+        ''' <summary>A placed socket dragged with the arrow tool while its floor shows the legend: the legend's resketch change keeps its values as given (it read a Schedule property the legend lacks and threw), and the socket moves.</summary>
+        <TestMethod()> Public Sub SocketDraggedBesideTheShownLegendMoves()
+            Dim floor = PlanProject.Building.ActiveFloor
+            floor.LegendVisible = True
+            ClickToolAt("SocketsTool", New Point(7, 7, 0))
+            Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
+            ClickToolAt("ArrowTool", New Point(7, 7, 0))
+            CType(frm.FocusedPanel, Architectural.UI.pnlBuildingModel).Editor2dMouseDown_Drag_MouseUp(New Point(7, 7, 0), New Point(8, 7, 0))
+            floor.LegendVisible = False
+            Assert.IsTrue(s.InsertionPoint.Equals2D(New Point(8, 7, 0), 0.001))
+        End Sub
+
+        ''' <summary>A symbol's Room and Board rows are combos of the active floor's rooms and of the boards (they were text boxes that never committed).</summary>
+        <TestMethod()> Public Sub SymbolGridOffersTheFloorsRoomsAndTheBoards()
+            Dim tool = ClickToolAt("SocketsTool", New Point(3, 3, 0))
+            Dim room As New Architectural.Elements.Room("Room 1", PlanProject.Building.ActiveFloor, Nothing)
+            PlanProject.Building.Rooms.Add(room)
+            Dim pg As New VelmeMex.WindowsForms.XPropertyGrid("English")
+            tool.InitializePropertyGrid(pg, New List(Of Architectural.Elements.Element) From {PlanProject.Building.Elements.OfType(Of eSymbol).Last})
+            PlanProject.Building.Rooms.Remove(room)
+            CollectionAssert.Contains(pg.Properties("Room").ComboBoxItems.Select(Function(i) i.Item).ToList, room)
+            CollectionAssert.Contains(pg.Properties("Pinakas").ComboBoxItems.Select(Function(i) i.Item).ToList, PlanProject.PPCNode.GetSubPinakesRecursive()(0))
+        End Sub
+
         <TestMethod()> Public Sub SynchroniseGivesTheCircuitThePlansPowerInKW()
             Dim project As New ElectricalProject("Job sync", ElectricalStandard.HD384, "")
             Dim board = project.PPCNode.GetSubPinakesRecursive()(0)

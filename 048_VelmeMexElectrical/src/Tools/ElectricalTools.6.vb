@@ -279,7 +279,7 @@ Namespace Tools
                     For Each legend As FloorLegend In DirtyLegends 'query: resketch these legends
                         ' The Schedule sketch name with Nothing values requests a schedule
                         ' resketch of the legend.
-                        Dim c As New UndoableChange(legend, "Schedule", Nothing, Nothing, Nothing)
+                        Dim c As New UndoableChange(legend, "Schedule", newValue:=Nothing, oldValue:=Nothing)
                         ' Each legend is queued at most once, even if several changed objects hit
                         ' it.
                         If Not res.Select(Function(ac) ac.DataObject).Contains(c.DataObject) Then res.Add(c)

@@ -257,8 +257,9 @@ Namespace Tools
 
         Public Sub InitializePropertyGrid(pg As WindowsForms.XPropertyGrid, selection As List(Of Architectural.Elements.Element)) Implements Architectural.Tools.ITool.InitializePropertyGrid
             If _Equipment IsNot Nothing Then _Equipment.InitializePropertyGrid(pg, selection) : Return
-            ' One symbol shows its placement, tag and electrical data, with the circuits of its
-            ' board to choose from; several only what they share.
+            ' One symbol shows its placement, tag and electrical data, with the rooms of the active
+            ' floor, the boards and the circuits of its board to choose from; several only what
+            ' they share.
             If selection.Count = 1 Then
                 pg.Initialize({"SymbolName", "Room", "Pinakas", "Circuit", "InsertionPoint", "Elevation", "ConnectionHeight", "Scale", "Rotation", "Color",
                                "ShowTag", "Tag", "TagHeight", "Power", "IP", "LoadCategory", "SeparateRowFlag"}, True)
@@ -272,6 +273,26 @@ Namespace Tools
                         If symbol.Pinakas IsNot Nothing Then .ComboBoxItems.AddRange(symbol.Pinakas.AllCircuits.Select(Function(c) New WindowsForms.XComboItem(c.SingleLineNo & "-" & c.Load.Name, c)))
                         .UnboundValue = symbol.Circuit
                         .ValueType = GetType(Circuit)
+                    End With
+                End If
+                If pg.Properties.ContainsKey("Room") Then
+                    With pg.Properties("Room")
+                        .EditorType = WindowsForms.PropertiesGrid.EditorTypes.ComboBox
+                        .ComboBoxItems.Clear()
+                        ' The "-" item carries Nothing so the room can be cleared.
+                        .ComboBoxItems.Add(New WindowsForms.XComboItem("-", Nothing))
+                        .ComboBoxItems.AddRange(From r As Room In _project.Building.GetRooms(_project.Building.ActiveFloor) Select New WindowsForms.XComboItem(r.Name, r))
+                    End With
+                End If
+                ' The board is unbound, as for several symbols: its change also clears the circuit.
+                If symbol IsNot Nothing AndAlso pg.Properties.ContainsKey("Pinakas") Then
+                    With pg.Properties("Pinakas")
+                        .EditorType = WindowsForms.PropertiesGrid.EditorTypes.ComboBox
+                        .ComboBoxItems.Clear()
+                        .ComboBoxItems.Add(New WindowsForms.XComboItem("-", Nothing))
+                        .ComboBoxItems.AddRange(_project.PPCNode.GetSubPinakesRecursive.Select(Function(p) New WindowsForms.XComboItem(p.ShortName, p)))
+                        .UnboundValue = symbol.Pinakas
+                        .ValueType = GetType(Pinakas)
                     End With
                 End If
             Else
