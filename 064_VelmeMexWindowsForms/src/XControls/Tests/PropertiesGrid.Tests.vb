@@ -1,6 +1,7 @@
 Imports System.Windows.Forms
 Imports Microsoft.VisualStudio.TestTools.UnitTesting
 Imports Infragistics.Win.UltraWinTree
+Imports Infragistics.Win.UltraWinGrid
 
 Namespace XControls.Tests
 <TestClass()> Public Class PropertiesGridEditing
@@ -68,6 +69,44 @@ Namespace XControls.Tests
         Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
         Assert.AreEqual("Room 2", tree.GetNodeByKey("MyProperty").Cells("Value").Text)
     End Sub
+
+
+    ''' <summary>
+    ''' A number typed into a grid cell outside its property's Min..Max (150, Max 100) is dropped
+    ''' when the edit ends, and the object keeps its old value.
+    ''' </summary>
+    <TestMethod()> Public Sub GridEditOutOfRangeIsDropped()
+        Dim obj As New ObjWithRange
+        Dim ug As New UltraGrid With {.Dock = DockStyle.Fill}
+        Dim translations As New Dictionary(Of String, Dictionary(Of String, String)) From {{"en", New Dictionary(Of String, String)}}
+        Dim xg As New XGrid(ug, Infragistics.Grids.GridMode.Editor, "en", translations, "")
+        xg.Datasource = New System.ComponentModel.BindingList(Of ObjWithRange) From {obj}
+        Using form As New Form
+            form.Controls.Add(ug)
+            form.Show()
+            Application.DoEvents()
+            ug.ActiveCell = ug.Rows(0).Cells("MyProperty")
+            ug.PerformAction(UltraGridAction.EnterEditMode)
+            ug.EditingControl.Text = "150"
+            ug.PerformAction(UltraGridAction.ExitEditMode)
+        End Using
+        Assert.AreEqual(0.2, obj.MyProperty)
+    End Sub
+
+    ''' <summary>
+    ''' A test object with one number property whose schema allows 0..100.
+    ''' </summary>
+    Public Class ObjWithRange
+        Dim _MyProperty As New DataTypes.TDouble(0.2, "", "N3", 0, 100)
+        Public Property MyProperty As Double
+            Get
+                Return _MyProperty.Value
+            End Get
+            Set(value As Double)
+                _MyProperty.Value = value
+            End Set
+        End Property
+    End Class
 
 End Class
 End Namespace
