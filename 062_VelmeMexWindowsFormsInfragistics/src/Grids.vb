@@ -45,7 +45,6 @@ Public Class Grids
     DropDown
     Editor
     ColumnConfigurator
-    [Edit]
     Editable
     EditMode
     CheckboxSelection
@@ -53,7 +52,6 @@ Public Class Grids
     SingleRowInForm
     Options
     AddRemoveOnly
-    ReadWrite
     DataManipulator
     EditWithInsertAndDelete
     Allfunctions
@@ -85,6 +83,9 @@ Public Class Grids
     AllowSaveLayout
     DefaultLayoutMode
     EditableGridStandardBehavior
+    ' Edit and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo).
+    [Edit] = Editor
+    ReadWrite = DataManipulator
   End Enum
 
   ''' <summary>
