@@ -27,6 +27,14 @@ Imports VelmeMex.Localization
             Dim file = CType(cases(i), DataTypes.IHasResources).ResourceFile
             Assert.IsTrue(ResourceFiles.LoadLocalizedObjectInfo(file, "English").ContainsKey(CStr(cases(i + 1))), file)
         Next
+        ' The heat emitter tools' ribbon group, and the radiator's parameters button, read their captions from Heating\HeatingElementsTool.
+        Dim captions As New List(Of String)
+        For Each tool In {"FCU", "DHWBoiler", "DuctedFanCoil", "Radiator"}
+            Architectural.Tests.Abbreviations.ClickTool(tool)
+            captions.Add(pnl.ActiveTool.Toolset.Ribbon.Tab("TabModel").Group("GroupHEL").Caption)
+        Next
+        captions.Add(pnl.ActiveTool.Toolset.Ribbon.Tab("TabModel").Group("GroupHEL").Tools.First(Function(t) t.Key = "RadiatorParameters").Caption)
+        Assert.AreEqual("Fan coil unit|DHW boiler|Ducted fan coil unit|Radiator|Radiator parameters", String.Join("|", captions))
     End Sub
 
     <TestMethod()> Public Sub WeatherFilesLibrary_LocationsGridHasItsHeadings()

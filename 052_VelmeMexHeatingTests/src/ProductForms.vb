@@ -54,7 +54,7 @@ Public Class ProductForms
     <TestMethod()>
     Public Sub pnlHeatingModels_GridHeadings()
         ' Every heating family's models grid heads each column its table lists, but the button columns.
-        Dim blank As New List(Of String)
+        Dim blank As New List(Of String), heads As New Dictionary(Of String, String)
         Dim cats = Manager.Instance.ProductCategories.Union(VelmeMex.Heating.Products.ManagerHeating.ProductCategoriesGroups.Values.SelectMany(Function(l) l)).ToArray
         Using pnl As New VelmeMex.Products.UI.pnlLibProducts(cats, "")
             Dim seen As New HashSet(Of String)
@@ -66,10 +66,14 @@ Public Class ProductForms
                 Dim grid = CType(pnl.Controls.Find("tabModels", True)(0).Controls(0).Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
                 For Each c In cols
                     If grid.DisplayLayout.Bands(0).Columns(c).Header.Caption.Split({vbNewLine}, StringSplitOptions.None)(0).Trim = "" Then blank.Add(nd.Tag.GetType.Name & " " & c)
+                    heads(c) = grid.DisplayLayout.Bands(0).Columns(c).Header.Caption
                 Next
             Next
         End Using
         Assert.AreEqual("", String.Join(", ", blank.Distinct))
+        ' Port 1 is named as the other ports are; the pipes' weight per metre, which has no unit of its own, shows kg/m as the other units show.
+        Assert.AreEqual("Port 1 DN|Port 1 DN units", heads("Port1.DNViewValue") & "|" & heads("Port1.DNViewUnits"))
+        Assert.AreEqual("Weight per metre" & vbNewLine & " [kg/m] ", heads("Kg_per_m"))
     End Sub
 
     <TestMethod()>

@@ -54,6 +54,13 @@ Namespace Tests
             pg.Source = symbol
             Assert.AreEqual("All categories|Lighting and devices|Machinery", String.Join("|", pg.Properties("LoadCategory").ComboBoxItems))
             Assert.IsFalse(pg.Properties.Any(Function(p) p.CategoryCaption = ""))
+            ' The room's grid heads its categories and names its rows from Architectural.Elements.Room.
+            Dim room As New Architectural.Elements.Room With {.Name = "Kitchen"}
+            pg = New VelmeMex.WindowsForms.XPropertyGrid("English")
+            ClickToolAt("RoomTool", Nothing).InitializePropertyGrid(pg, New List(Of Architectural.Elements.Element) From {room})
+            pg.Source = room
+            Assert.AreEqual("General|Appearance|Room name text", String.Join("|", pg.Properties.GroupBy(Function(p) p.Category).Select(Function(g) g.First.CategoryCaption)))
+            Assert.AreEqual("Floor area|Text height|Text position", String.Join("|", {"Area", "TextHeight", "TextPoint"}.Select(Function(k) pg.Properties(k).Name)))
             Using cables As New Libraries.UI.pnlLibCables, f As New Form
                 f.Controls.Add(cables) : f.Show()
                 For Each n In {cables.MyTree.Nodes(0), cables.MyTree.Nodes(0).Nodes(0), cables.MyTree.Nodes(0).Nodes(0).Nodes(0)}
