@@ -78,9 +78,10 @@ Partial Public Class PropertiesGrid
 	    ButtonEditor = EditorButton
 	    ''' <summary>A radiator's type, picked from the list of its enumeration's values.</summary>
 	    Radiator = EnumComboBox
-	    ''' <summary>A cell the user clicks to open the editor of the value (a list of accessories, a collection), as Button.</summary>
-	    Link = Button
-	    CollectionEditor = Button
+	    ''' <summary>A read-only list (of accessories, a collection) whose items Prev/Next step through, as ObjectList: a click elsewhere in its cell opens the editor of the list.</summary>
+	    Link = ObjectList
+	    CollectionEditor = ObjectList
+	    ButtonName = ObjectList
 	    ''' <summary>A value picked from the list the caller gives (a type of the building), its text shown as a link: as Combobox.</summary>
 	    Hyperlink = Combobox
 	    ''' <summary>No inline editor: the cell's button (its ButtonImage) opens the caller's editor, as Button.</summary>

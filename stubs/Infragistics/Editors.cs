@@ -233,10 +233,12 @@ namespace Infragistics.Win.UltraWinEditors
         public Appearance Appearance { get; set; } = new Appearance();
         public bool UseAppStyling { get; set; } = true;
         public event EventHandler ValueChanged;
-        public void Sync() { base.Items.Clear(); foreach (var i in _list.ValueListItems) base.Items.Add(i); }
+        bool _syncing;
+        /// <summary>Refills the shown list from the value list, keeping the value chosen (no ValueChanged).</summary>
+        public void Sync() { var v = (base.SelectedItem as ValueListItem)?.DataValue; _syncing = true; try { base.Items.Clear(); foreach (var i in _list.ValueListItems) base.Items.Add(i); Value = v; } finally { _syncing = false; } }
         protected override void OnDropDown(EventArgs e) { Sync(); base.OnDropDown(e); }
-        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); var v = _list.SelectedIndex; Sync(); }
-        protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); ValueChanged?.Invoke(this, e); }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Sync(); }
+        protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); if (!_syncing) ValueChanged?.Invoke(this, e); }
     }
 
     public class UltraCheckEditor : CheckBox

@@ -192,7 +192,7 @@ namespace Infragistics.Win.UltraWinTree
         public string Key { get { return Column?.Key; } }
         object _value;
         public object Value { get { return _value; } set { var old = _value; _value = value; Node.Control?.CellValueSet(this, old); } }
-        public string Text { get { var v = _value; if (v == null) return ""; int i = -1; var vl = ValueList ?? Column.ValueList ?? (EditorComponentResolved as UltraWinEditors.UltraComboEditor)?.ValueList; if (vl != null) return vl.GetText(v, ref i); if (v is IFormattable f && !string.IsNullOrEmpty(Column.Format)) return f.ToString(Column.Format, Column.FormatProvider); return v.ToString(); } }
+        public string Text { get { var v = _value; int i = -1; var vl = ValueList ?? Column.ValueList ?? (EditorComponentResolved as UltraWinEditors.UltraComboEditor)?.ValueList; if (vl != null) return vl.GetText(v, ref i); if (v == null) return ""; if (v is IFormattable f && !string.IsNullOrEmpty(Column.Format)) return f.ToString(Column.Format, Column.FormatProvider); return v.ToString(); } }
         public Appearance Appearance { get; set; } = new Appearance();
         public Appearance ActiveAppearance { get; set; } = new Appearance();
         public AllowCellEdit AllowEdit { get; set; }
@@ -543,7 +543,42 @@ namespace Infragistics.Win.UltraWinTree
         public bool AllowDrop2 { get; set; }
         public int ExpansionIndicatorSize { get; set; }
         public new ImageList ImageList { get { return base.ImageList; } set { base.ImageList = value; } }
-        public UIElement UIElement { get { return new UIElement { Control = this }; } }
+        /// <summary>
+        /// The tree's surface: per shown row an element for each visible cell, where its text stands in the row (the
+        /// last one reaching the row's end), holding the cell editor's visible buttons, which sit after the row's text.
+        /// </summary>
+        public UIElement UIElement
+        {
+            get
+            {
+                var root = new UltraTreeUIElement { Control = this, Rect = ClientRectangle };
+                foreach (var p in _shown)
+                {
+                    if (!p.Value.IsVisible) continue;
+                    var row = p.Value.Bounds;
+                    var cols = p.Key.ColumnSetResolved?.Columns.Where(k => k.Visible).ToList() ?? new List<UltraTreeNodeColumn>();
+                    string before = "";
+                    for (int k = 0; k < cols.Count; k++)
+                    {
+                        var cell = p.Key.Cells[cols[k]];
+                        int x = row.Left + (before.Length == 0 ? 0 : TextRenderer.MeasureText(before, Font).Width);
+                        if (cell.Text.Length > 0) before += cell.Text + "  |  ";
+                        int end = k == cols.Count - 1 ? ClientSize.Width : row.Left + TextRenderer.MeasureText(before, Font).Width;
+                        var ce = new UltraTreeNodeCellUIElement(cell) { Parent = root, Control = this, Rect = new Rectangle(x, row.Top, Math.Max(0, end - x), row.Height) };
+                        foreach (var b in EditorButtonRects(cell, row)) ce.ChildElements.Add(new UltraWinEditors.EditorButtonUIElement { Parent = ce, Control = this, Button = b.Key, Rect = b.Value });
+                        root.ChildElements.Add(ce);
+                    }
+                }
+                return root;
+            }
+        }
+        /// <summary>The visible buttons on the right of the cell's editor, laid side by side after the row's text.</summary>
+        List<KeyValuePair<UltraWinEditors.EditorButtonBase, Rectangle>> EditorButtonRects(UltraTreeNodeCell cell, Rectangle row)
+        {
+            var buttons = (cell.EditorResolved as EmbeddableEditorButtonBase)?.ButtonsRight.Where(b => b.Visible && b is UltraWinEditors.EditorButton).ToList() ?? new List<UltraWinEditors.EditorButtonBase>();
+            int w = row.Height + 4, x = row.Right + 4;
+            return buttons.Select((b, k) => new KeyValuePair<UltraWinEditors.EditorButtonBase, Rectangle>(b, new Rectangle(x + k * w, row.Top, w, row.Height))).ToList();
+        }
         public UltraTreeNode TopNode2 { get { return Nodes.Count > 0 ? Nodes[0] : null; } }
 
         public UltraTreeNode ActiveNode
@@ -711,6 +746,12 @@ namespace Infragistics.Win.UltraWinTree
             var cell = n.Cells.FirstOrDefault(c => c.Column.Visible && CellEditResolved(c) == AllowCellEdit.Full);
             cell?.BeginEdit();
         }
+        /// <summary>A click on a cell's editor button clicks it, before the tree's MouseUp.</summary>
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            if (e.Button == MouseButtons.Left) ((UIElement.ElementFromPoint(e.Location) as UltraWinEditors.EditorButtonUIElement)?.Button as UltraWinEditors.EditorButton)?.PerformClick();
+            base.OnMouseUp(e);
+        }
         AllowCellEdit CellEditResolved(UltraTreeNodeCell c)
         {
             return c.AllowEdit != AllowCellEdit.Default ? c.AllowEdit : c.Column.AllowCellEdit != AllowCellEdit.Default ? c.Column.AllowCellEdit : ColumnSettings.AllowCellEdit;
@@ -839,6 +880,19 @@ namespace Infragistics.Win.UltraWinTree
             }
         }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Render(); }
+        /// <summary>Paints as the tree does, then the shown rows' editor buttons after their text.</summary>
+        protected override void WndProc(ref Message m)
+        {
+            base.WndProc(ref m);
+            if (m.Msg != 0x000F || IsDisposed) return;
+            using (var g = CreateGraphics())
+                foreach (var b in UIElement.ChildElements.SelectMany(c => c.ChildElements).OfType<UltraWinEditors.EditorButtonUIElement>())
+                {
+                    ControlPaint.DrawButton(g, b.Rect, ButtonState.Normal);
+                    if (b.Button.Appearance.Image is Image img) g.DrawImage(img, b.Rect.Left + (b.Rect.Width - 16) / 2, b.Rect.Top + (b.Rect.Height - 16) / 2, 16, 16);
+                    else TextRenderer.DrawText(g, ((UltraWinEditors.EditorButton)b.Button).Text, Font, b.Rect, ForeColor);
+                }
+        }
         protected override void OnAfterSelect(TreeViewEventArgs e)
         {
             base.OnAfterSelect(e);

@@ -519,7 +519,7 @@ Namespace Tools
 
                 pg = proGrid.Properties("InletAccessories")
                 pg.Category = "Cat_Accessories"
-                pg.EditorType = PropertiesGrid.EditorTypes.Button
+                pg.EditorType = PropertiesGrid.EditorTypes.ButtonName
                 pg.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
                 ' Table and Model sub-rows are shown only when at least one accessory exists.
                 If hg.InletAccessories.Count > 0 Then pg.AddSubProperties(New String() {"Table", "Model"}, False)
@@ -527,7 +527,7 @@ Namespace Tools
 
                 pg = proGrid.Properties("OutletAccessories")
                 pg.Category = "Cat_Accessories"
-                pg.EditorType = PropertiesGrid.EditorTypes.Button
+                pg.EditorType = PropertiesGrid.EditorTypes.ButtonName
                 pg.ButtonImage = Imaging.Utils.GetImage("Products/ballvalve16.png")
                 If hg.OutletAccessories.Count > 0 Then pg.AddSubProperties(New String() {"Table", "Model"}, False)
                 pg = Nothing

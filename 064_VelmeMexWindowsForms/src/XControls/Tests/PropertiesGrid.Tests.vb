@@ -69,5 +69,44 @@ Namespace XControls.Tests
         Assert.AreEqual("Room 2", tree.GetNodeByKey("MyProperty").Cells("Value").Text)
     End Sub
 
+    ''' <summary>
+    ''' A read-only list shown by a collection editor (a radiator's inlet accessories): a click on its
+    ''' value, off the Prev/Next buttons, asks the caller to open the list's editor.
+    ''' </summary>
+    <TestMethod()> Public Sub ClickOnAReadOnlyCollectionOpensItsEditor()
+        Dim obj As New ObjWithProperty(Of List(Of String))(New List(Of String) From {"Ball valve"})
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Dock = DockStyle.Fill}
+        grid.InitializeProperties({New PropertiesGrid.PropData("MyProperty", False, "Inlet accessories", bAllowEdit:=False, eControlType:=PropertiesGrid.EditorTypes.CollectionEditor)})
+        grid.Source = obj
+        Dim clicked As String = Nothing
+        AddHandler grid.PropertyButtonClicked, Sub(sender, propData) clicked = propData.Path
+        Using form As New Form
+            form.Controls.Add(grid)
+            form.Show()
+            Application.DoEvents()
+            Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+            Dim node = CType(tree, System.Windows.Forms.TreeView).Nodes.Cast(Of TreeNode).Single(Function(n) CType(n.Tag, UltraTreeNode).Key = "MyProperty")
+            ' The mouse let go over the end of the value's text, as the tree control raises it.
+            GetType(Control).GetMethod("OnMouseUp", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(tree, {New MouseEventArgs(MouseButtons.Left, 1, node.Bounds.Right - 2, node.Bounds.Top + 2, 0)})
+        End Using
+        Assert.AreEqual("MyProperty", clicked)
+    End Sub
+
+    ''' <summary>
+    ''' A combo property whose value is Nothing shows the text of the list's item for Nothing ("-").
+    ''' </summary>
+    <TestMethod()> Public Sub ComboShowsTheItemOfNothing()
+        Dim room As New ObjWithProperty(Of String)("Room 1")
+        Dim obj As New ObjWithProperty(Of ObjWithProperty(Of String))(Nothing)
+        Dim prop As New PropertiesGrid.PropData("MyProperty", False, "Room", eControlType:=PropertiesGrid.EditorTypes.Combobox)
+        prop.ComboBoxItems.Add(New XComboItem("-", Nothing))
+        prop.ComboBoxItems.Add(New XComboItem(room.MyProperty, room))
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Dock = DockStyle.Fill}
+        grid.InitializeProperties({prop})
+        grid.Source = obj
+        Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+        Assert.AreEqual("-", tree.GetNodeByKey("MyProperty").Cells("Value").Text)
+    End Sub
+
 End Class
 End Namespace
