@@ -89,6 +89,56 @@ Public Class Sketches
     End Sub
 
     <TestMethod()>
+    Public Sub FCU_WithABallValveAndAStopEndOnItsInlet_Sketches3DThem()
+        Abbreviations.TestInitialize()
+        Architectural.Tests.Abbreviations.ClickTool("FCU")
+        Architectural.Tests.Abbreviations.Click(0, 0)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Last
+        Dim document = New VectorDraw.Professional.Components.vdDocumentComponent().Document
+        Dim bare = fcu.GetSketch3D(document, False).Figures.Count
+        Dim tables = CType(VelmeMex.Products.Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.Standard, Abbreviations.prjh.Units), VelmeMex.Piping.Products.PipeAccessoriesLibrary).GetAccessories()
+        ' A ball valve, then a stop end that closes the inlet, as the accessories dialog adds them.
+        fcu.InletAccessories.Add(New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(Abbreviations.prjh, tables.First(Function(t) t.Function = VelmeMex.Piping.Products.PipeAccessoryTable.PrimaryFunction.BallValve)))
+        fcu.InletAccessories.Add(New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(Abbreviations.prjh, tables.First(Function(t) t.Ways = VelmeMex.Piping.Products.PipeAccessoryTable.NoOfWaysAndShape.ONE_WAY)))
+        fcu.UpdateGeometry(Nothing)
+        Assert.IsTrue(fcu.GetSketch3D(document, False).Figures.Count > bare)
+    End Sub
+
+    <TestMethod()>
+    Public Sub FCU_InletAccessoriesRow_CountsAStopEndAddedInItsDialog()
+        Abbreviations.TestInitialize()
+        Architectural.Tests.Abbreviations.ClickTool("FCU")
+        Architectural.Tests.Abbreviations.Click(0, 0)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Heating.Elements.FanCoilUnit).Last
+        Architectural.Tests.Abbreviations.ClickArrowTool()
+        Architectural.Tests.Abbreviations.Click(fcu.ElementBoundingBox.Center)
+        Dim tables = CType(VelmeMex.Products.Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.Standard, Abbreviations.prjh.Units), VelmeMex.Piping.Products.PipeAccessoriesLibrary).GetAccessories()
+        ' The dialog the row's click shows gets a ball valve, then a stop end, and is closed with OK.
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   Dim dlg = System.Windows.Forms.Application.OpenForms.OfType(Of VelmeMex.Piping.UI.frmElementAccessories).FirstOrDefault
+                                   If dlg Is Nothing Then Return
+                                   timer.Stop()
+                                   Dim list = dlg.GetNewAccessories.Single(Function(p) p.Key.Accessories Is fcu.InletAccessories).Value
+                                   list.Add(New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(Abbreviations.prjh, tables.First(Function(t) t.Function = VelmeMex.Piping.Products.PipeAccessoryTable.PrimaryFunction.BallValve)))
+                                   list.Add(New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(Abbreviations.prjh, tables.First(Function(t) t.Ways = VelmeMex.Piping.Products.PipeAccessoryTable.NoOfWaysAndShape.ONE_WAY)))
+                                   dlg.DialogResult = System.Windows.Forms.DialogResult.OK
+                               End Sub
+        timer.Start()
+        Dim controls As New Stack(Of System.Windows.Forms.Control)({TestBed.Current.mainForm})
+        Dim grid As WindowsForms.PropertiesGrid = Nothing
+        While grid Is Nothing
+            Dim c = controls.Pop()
+            grid = TryCast(c, WindowsForms.PropertiesGrid)
+            For Each child As System.Windows.Forms.Control In c.Controls
+                controls.Push(child)
+            Next
+        End While
+        grid.SimulateClick("InletAccessories")
+        StringAssert.Contains(grid.GetTextualRepresentation(), "1 / 2")
+    End Sub
+
+    <TestMethod()>
     Public Sub Radiator_InARoom_IsSelectedByAClickOnTheUpperHalfOfItsSymbol()
         Abbreviations.TestInitialize()
         Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))

@@ -645,13 +645,13 @@ Namespace Elements
         Protected MustOverride ReadOnly Property ConnectionPortOutletOnModel As ConnectionPort
 
         ''' <summary>
-        ''' The port the supply pipe joins: the last port of the inlet accessories. Each read
-        ''' renames it and gives it the supply water colour.
+        ''' The port the supply pipe joins: the last unplugged port of the inlet accessories, as
+        ''' for ConnectionPipe, also where a stop end closes them. Each read renames it and gives
+        ''' it the supply water colour.
         ''' </summary>
         Public ReadOnly Property ConnectionPortInlet As ConnectionPort
             Get
-                Dim inlet = _InletAccessories.FinalPort
-                If inlet Is Nothing Then Return Nothing
+                Dim inlet = _InletAccessories.LastUnpluggedPort
                 inlet.Name = "InletPort"
                 If Project IsNot Nothing Then inlet.VectorColor = Project.PipeSettings.HeatingWaterSupplyFluidColor
                 Return inlet
@@ -663,8 +663,7 @@ Namespace Elements
         ''' </summary>
         Public ReadOnly Property ConnectionPortOutlet As ConnectionPort
             Get
-                Dim outlet = _OutletAccessories.FinalPort
-                If outlet Is Nothing Then Return Nothing
+                Dim outlet = _OutletAccessories.LastUnpluggedPort
                 outlet.Name = "OutletPort"
                 If Project IsNot Nothing Then outlet.VectorColor = Project.PipeSettings.HeatingWaterReturnFluidColor
                 Return outlet
