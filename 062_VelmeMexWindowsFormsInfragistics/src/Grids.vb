@@ -33,7 +33,6 @@ Public Class Grids
     Cards
     Dialog
     MultiRowDetail
-    Slave
     WithSortandFilter
     ActiveRow
     Big
@@ -83,8 +82,10 @@ Public Class Grids
     AllowSaveLayout
     DefaultLayoutMode
     EditableGridStandardBehavior
-    ' Edit and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo).
+    ' Edit, Slave and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
+    ' a slave grid's owner takes its edits from XGrid's ChangedData (the circuits grid).
     [Edit] = Editor
+    Slave = Editor
     ReadWrite = DataManipulator
   End Enum
 
@@ -233,7 +234,7 @@ Public Class Grids
     Select Case GridMode
       ' View and remove-only modes use RowSelect, so a click selects the row instead of opening a
       ' cell editor. The edit modes mark the active cell with a bold font and a black border.
-      Case Grids.GridMode.ViewOnly, Grids.GridMode.[ReadOnly], Grids.GridMode.View, Grids.GridMode.NoEdit, Grids.GridMode.ListOnly, Grids.GridMode.Selecter, Grids.GridMode.Cards, Grids.GridMode.Dialog, Grids.GridMode.MultiRowDetail, Grids.GridMode.Slave, Grids.GridMode.WithSortandFilter, Grids.GridMode.ActiveRow, Grids.GridMode.Big, Grids.GridMode.Grouped, Grids.GridMode.Layout, Grids.GridMode.Medium, Grids.GridMode.SingleChildren, Grids.GridMode.none, Grids.GridMode.DropDown, Grids.GridMode.Initial, Grids.GridMode.Library, Grids.GridMode.Browse, Grids.GridMode.ReadOnlyGrid, Grids.GridMode.[Select], Grids.GridMode.Selection, Grids.GridMode.SelectionWithMultipleSelection, Grids.GridMode.ScrollableSelectable, Grids.GridMode.SingleRow, Grids.GridMode.ViewSelect, Grids.GridMode.Grid, Grids.GridMode.NameDescription
+      Case Grids.GridMode.ViewOnly, Grids.GridMode.[ReadOnly], Grids.GridMode.View, Grids.GridMode.NoEdit, Grids.GridMode.ListOnly, Grids.GridMode.Selecter, Grids.GridMode.Cards, Grids.GridMode.Dialog, Grids.GridMode.MultiRowDetail, Grids.GridMode.WithSortandFilter, Grids.GridMode.ActiveRow, Grids.GridMode.Big, Grids.GridMode.Grouped, Grids.GridMode.Layout, Grids.GridMode.Medium, Grids.GridMode.SingleChildren, Grids.GridMode.none, Grids.GridMode.DropDown, Grids.GridMode.Initial, Grids.GridMode.Library, Grids.GridMode.Browse, Grids.GridMode.ReadOnlyGrid, Grids.GridMode.[Select], Grids.GridMode.Selection, Grids.GridMode.SelectionWithMultipleSelection, Grids.GridMode.ScrollableSelectable, Grids.GridMode.SingleRow, Grids.GridMode.ViewSelect, Grids.GridMode.Grid, Grids.GridMode.NameDescription
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No

@@ -265,6 +265,25 @@ Namespace Tests
             Assert.IsFalse(rows(0).Selected)
         End Sub
 
+        <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim row = grid.Rows(0).ChildBands(0).Rows(0)
+            ' The user types a power into the circuit's cell and leaves it.
+            Dim view As DataGridView = grid
+            view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is row).Cells("Circuit.Load.kw")
+            Assert.IsTrue(view.BeginEdit(True))
+            view.EditingControl.Text = "7"
+            view.EndEdit()
+            Application.DoEvents()
+            Assert.AreEqual(7.0, CType(row.ListObject, UI.CircuitRow).Circuit.Load.kW)
+        End Sub
+
         <TestMethod()> Public Sub LOMViewHeadsItsColumns()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
