@@ -778,7 +778,7 @@ Public Class ElectricalProject
 
     ''' <summary>
     ''' Items are collected in this order: all boards, then each inverter with its PV strings
-    ''' and DC panel cables, then emergency generators, then UPS units.
+    ''' and DC panel cables, then emergency generators, then UPS units, then transformers.
     ''' </summary>
     Private ReadOnly Property EOQ As EstimateOfQuantities
         Get
@@ -825,6 +825,10 @@ Public Class ElectricalProject
             UninterruptedPowerSources.ToList.
                 ForEach(Sub(ups)
                             result.AddRange(ups.GetEstimateOfQuantitiesItem)
+                        End Sub)
+            PPCNode.GetTransformersRecursive.ToList.
+                ForEach(Sub(trafo)
+                            result.AddRange(trafo.GetEstimateOfQuantitiesItem)
                         End Sub)
 
             Return result

@@ -416,6 +416,18 @@ Namespace Tests
             Assert.AreEqual(1000.0, board.GetExtraIncomerCircuit(trafo).Materials.Single.LibMaterialDetails?.RatedValue)
         End Sub
 
+        ''' <summary>The default transformer of a new MV board is one row of the project's bill of quantities, with its model and 630 kVA.</summary>
+        <TestMethod()> Public Sub DefaultTransformerIsInTheProjectBOQ()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(project.PPCNode, dist.MyTree.Nodes)
+            dist.Action("addpinakashv")
+            Dim trafo = project.PPCNode.GetTransformersRecursive.Last
+            Dim item = project.BillOfQuantity.Single(Function(i) i.Description = $"{trafo.Model.Table.Name}, {trafo.Model.Name}")
+            Assert.AreEqual("630 kVA", item.NominalValue)
+        End Sub
+
         ''' <summary>A material clicked in Libraries -> Switchgear materials gives every brand's picture box its picture, the last ones (SIEMENS, Bravotix) too.</summary>
         <TestMethod()> Public Sub SwitchgearMaterialClickShowsEveryBrandPicture()
             Using pnl As New Libraries.UI.pnlLibSwitchgearMaterials, f As New Form
