@@ -116,4 +116,13 @@ Public Class ProductForms
                                  End Sub)
     End Sub
 
+    <TestMethod()>
+    Public Sub frmRadiatorConnectionOptions_ButtonsShowWhole()
+        ' OK and Cancel lie wholly inside the dialog.
+        Using frm As New VelmeMex.Heating.UI.frmRadiatorConnectionOptions()
+            Assert.IsTrue(frm.ClientRectangle.Contains(CType(frm.AcceptButton, Control).Bounds))
+            Assert.IsTrue(frm.ClientRectangle.Contains(CType(frm.CancelButton, Control).Bounds))
+        End Using
+    End Sub
+
 End Class

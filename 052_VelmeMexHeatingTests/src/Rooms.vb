@@ -151,4 +151,27 @@ Imports VelmeMex.Applications
 		Architectural.Tests.Abbreviations.pnl.Editor2dSimulatePropertyGridValueChange("ArchRoom.IsHeated", True, False)
 		Assert.IsFalse(axroom.IsHeated)
 	End Sub
+
+	''' <summary>
+	''' Each radiator of a dragged selection takes the room its own new point lies in, not the room
+	''' under the drag's end point; a radiator dragged alone into another room takes that room.
+	''' </summary>
+	<TestMethod()> Sub DragTwoRadiators_EachTakesTheRoomItLandsIn()
+		Dim living = Architectural.Tests.Abbreviations.AddRoom(New Geometry.Point(0, 0, 0, -1, -1))
+		Dim kitchen = Architectural.Tests.Abbreviations.AddRoom(New Geometry.Point(5, 0, 0, -1, -1))
+		Dim rad1 = Abbreviations.AddRadiator(2.5, 1.1)
+		Dim rad2 = Abbreviations.AddRadiator(7.5, 1.1)
+		Abbreviations.ClickArrowTool()
+		Abbreviations.Click(New Geometry.Point(rad1.Point), Keys.None)
+		Abbreviations.Click(New Geometry.Point(rad2.Point), Keys.Control)
+		' Both move 1 m right: the drag ends in the kitchen, RAD1 lands at x 3.5 in the living room.
+		Architectural.Tests.Abbreviations.ClickAndDrag(New Geometry.Point(rad2.Point), rad2.Point.PolarRight(1))
+		Assert.AreEqual(3.5, rad1.Point.X, 0.001)
+		Assert.AreSame(living, rad1.Room.ArchRoom)
+		Assert.AreSame(kitchen, rad2.Room.ArchRoom)
+
+		Abbreviations.Click(New Geometry.Point(rad1.Point), Keys.None)
+		Architectural.Tests.Abbreviations.ClickAndDrag(New Geometry.Point(rad1.Point), rad1.Point.PolarRight(3))
+		Assert.AreSame(kitchen, rad1.Room.ArchRoom)
+	End Sub
 End Class

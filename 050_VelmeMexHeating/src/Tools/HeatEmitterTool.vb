@@ -593,7 +593,7 @@ Namespace Tools
 				If TypeOf Element Is DHWBoiler = False Then
 					
 					For Each r As VelmeMex.Architectural.Elements.Room In Element.Floor.Building.GetRooms(Element.Floor)
-						If r.IsPointInside(ToPoint, 0.05) Then
+						If r.IsPointInside(Element.Point.GetDisplaced(FromPoint, ToPoint), 0.05) Then
 							currentRoom = r
 							Exit For
 						End If
@@ -607,7 +607,7 @@ Namespace Tools
 						previousRoom = CType(Element, FanCoilUnit).Room
 					End If
 					
-					' A room change is recorded only when the drop point is inside a room, the
+					' A room change is recorded only when the emitter's new point is inside a room, the
 					' element already had one, and the two differ. The previous room wraps an
 					' architectural room, so the comparison is against ArchRoom, and
 					' Project.GetRoom maps the new one back. Dropping outside every room keeps the

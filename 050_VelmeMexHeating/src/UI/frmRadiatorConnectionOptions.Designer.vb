@@ -109,7 +109,7 @@ Partial Class frmRadiatorConnectionOptions
         '
         'ButtonOK
         '
-        Me.ButtonOK.Location = New System.Drawing.Point(292, 172)
+        Me.ButtonOK.Location = New System.Drawing.Point(212, 172)
         Me.ButtonOK.Name = "ButtonOK"
         Me.ButtonOK.Size = New System.Drawing.Size(90, 23)
         Me.ButtonOK.TabIndex = 9
@@ -117,7 +117,7 @@ Partial Class frmRadiatorConnectionOptions
         '
         'ButtonCancel
         '
-        Me.ButtonCancel.Location = New System.Drawing.Point(392, 172)
+        Me.ButtonCancel.Location = New System.Drawing.Point(312, 172)
         Me.ButtonCancel.Name = "ButtonCancel"
         Me.ButtonCancel.Size = New System.Drawing.Size(90, 23)
         Me.ButtonCancel.TabIndex = 10
