@@ -174,4 +174,23 @@ Imports VelmeMex.Applications
 		Architectural.Tests.Abbreviations.ClickAndDrag(New Geometry.Point(rad1.Point), rad1.Point.PolarRight(3))
 		Assert.AreSame(kitchen, rad1.Room.ArchRoom)
 	End Sub
+
+	''' <summary>
+	''' Air diffusers dragged together each take the room their own new point lies in.
+	''' </summary>
+	<TestMethod()> Sub DragTwoAirDiffusers_EachTakesTheRoomItLandsIn()
+		Dim living = Architectural.Tests.Abbreviations.AddRoom(New Geometry.Point(0, 0, 0, -1, -1))
+		Dim kitchen = Architectural.Tests.Abbreviations.AddRoom(New Geometry.Point(5, 0, 0, -1, -1))
+		Abbreviations.ClickAirDiffuserCeilingSupplyTool()
+		Architectural.Tests.Abbreviations.Click(2.5, 2.5)
+		Architectural.Tests.Abbreviations.Click(7.5, 2.5)
+		Dim diffusers = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.AirDiffuser).ToList
+		Abbreviations.ClickArrowTool()
+		Abbreviations.Click(New Geometry.Point(diffusers(0).Point), Keys.None)
+		Abbreviations.Click(New Geometry.Point(diffusers(1).Point), Keys.Control)
+		Architectural.Tests.Abbreviations.ClickAndDrag(New Geometry.Point(diffusers(1).Point), diffusers(1).Point.PolarRight(1))
+		Assert.AreEqual(3.5, diffusers(0).Point.X, 0.001)
+		Assert.AreSame(living, diffusers(0).Room.ArchRoom)
+		Assert.AreSame(kitchen, diffusers(1).Room.ArchRoom)
+	End Sub
 End Class

@@ -812,7 +812,7 @@ Public Class AirDiffuserTool
 
         Else
             ' Get current room based on current point
-            Dim currentRoom = element.Floor.Building.GetRooms(element.Floor).FirstOrDefault(Function(r) r.IsPointInside(toPoint, 0.05))
+            Dim currentRoom = element.Floor.Building.GetRooms(element.Floor).FirstOrDefault(Function(r) r.IsPointInside(displacedPoint, 0.05))
             ' If the new room is different...
             If Not currentRoom Is Nothing AndAlso Not element.Room Is Nothing AndAlso Not currentRoom Is element.Room.ArchRoom Then
 
