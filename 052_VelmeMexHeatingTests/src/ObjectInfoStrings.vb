@@ -47,6 +47,18 @@ Imports VelmeMex.Localization
         End Using
     End Sub
 
+    <TestMethod()> Public Sub PipeTool_HasTheStringsItsHandlersAsk()
+        ' The pipe tool's handlers (loop, branch, bypass, chamfer, elevate, split, riser column) read
+        ' their prompts, warnings and undo names from Heating\PipeTool: none shows "<key> not found".
+        Abbreviations.TestInitialize()
+        Dim tool = ClickSinglePipeTool()
+        Dim keys = {"Msg_PipeMustStartFromManifold", "toolTip_OnePipeCircuit", "toolTip_NewLoopPoint2", "toolTip_NewLoopPoint3", "toolTip_Radiator",
+                    "toolTip_Underfloor", "Msg_ConnectedWith", "toolTip_NewBranch", "toolTip_ConnectedWith", "toolTip_NewBranchPoint2", "toolTip_NewBranchPoint3",
+                    "Msg_AddedPipe", "Msg_ByPassPipe", "Msg_ChamferPipe", "Msg_ChangedElevation", "Msg_SpitPipe", "Msg_RiserColumnExtendsTo", "Msg_MaxColumnsPerProject"}
+        Assert.AreEqual("", String.Join(", ", keys.Where(Function(k) tool(k).EndsWith(" not found"))))
+        Assert.AreEqual("Click the next radiator, or the manifold to close the circuit", tool("toolTip_NewLoopPoint3", tool("toolTip_Radiator")))
+    End Sub
+
     ''' <summary>
     ''' The heating grids (a room, a pipe, a pipe fitting, the radiator, DHW cylinder, boiler, heat
     ''' pump, buffer tank, supply and return air diffusers, heat recovery ventilator, heating boiler,

@@ -91,12 +91,18 @@ Public Class ProductForms
 
     <TestMethod()>
     Public Sub pnlAirDiffuserModel_TechnicalData()
-        ' The air diffusers' model tab is handed its table with the model, and lists the model's technical data.
+        ' The air diffusers' model tab is handed its table with the model, and lists the model's technical data under headings in words.
         Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.AirDiffusers}, "")
             pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
             pnl.CurrentModel = CType(pnl.MyTree.SelectedNode.Tag, ModelTable).Models.First
             Dim diffuserPanel = ControlTester.GetAllChildControlsFlattened(pnl).OfType(Of VelmeMex.Heating.Products.UI.pnlAirDiffuserModelSpecific).Single
-            Assert.IsTrue(ControlTester.GetAllChildControlsFlattened(diffuserPanel).OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).First(Function(g) g.Name = "GridTechnicalData").Rows.Count > 0)
+            Dim grid = ControlTester.GetAllChildControlsFlattened(diffuserPanel).OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).First(Function(g) g.Name = "GridTechnicalData")
+            Assert.IsTrue(grid.Rows.Count > 0)
+            ' Each heading and group heading names its column in words above its symbol and unit.
+            Dim blank = grid.DisplayLayout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Where(Function(c) Not c.Hidden AndAlso c.Header.Caption.Split({vbNewLine}, StringSplitOptions.None)(0).Trim = "").Select(Function(c) c.Key).
+                Concat(grid.DisplayLayout.Bands(0).Groups.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridGroup).Where(Function(g) g.Header.Caption.Trim = "").Select(Function(g) g.Key))
+            Assert.AreEqual("", String.Join(", ", blank))
+            Assert.AreEqual("Throw to 0.5 m/s" & vbNewLine & "(T,05)" & vbNewLine & " [m] ", grid.DisplayLayout.Bands(0).Columns("T_05").Header.Caption)
         End Using
     End Sub
 
