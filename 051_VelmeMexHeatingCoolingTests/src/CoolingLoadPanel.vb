@@ -413,6 +413,51 @@ Public Class CoolingLoadPanel
     End Sub
 
     <TestMethod>
+    Public Sub ZonePsychrometry_OfAFlatAddedFromTheProjectTree()
+        ' A flat added from the project tree menu becomes the active one and takes the room drawn
+        ' next. With no save in between, its zone psychrometry shows that room's sensible load.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        pnl.ExtraTools.UpdateProjectTree()
+        pnl.ExtraTools.ProjectTree.ContextMenuStrip.Items("AddFlat").PerformClick()
+        Dim flat = prjh.Flats.Last
+        ClickRoomTool()
+        ClickBoxPoints(20, 0, 10, 10)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        SelectTreeNode("CoolingLoadTree", $"{flat.guid}#ZonePsychrometry")
+        Dim room = prjh.Rooms().Single(Function(r) r.ArchRoom.Flat Is flat)
+        Assert.IsTrue(room.RSH > 0 AndAlso flat.RSH = room.RSH, $"flat {flat.RSH}, room {room.RSH}")
+        StringAssert.StartsWith(FocusedPanelTester.GetControl(Of Label)("Label13").Text.Trim, room.RSH.ToString("N0"))
+    End Sub
+
+    <TestMethod>
+    Public Sub LocalShadingsNode_DeeperOverhangLessWindowGain()
+        ' The node edits the project's shading: a deeper overhang set there shades a window that
+        ' uses it (as a project file's window may), so its solar gain falls on the next calculation.
+        ClickWallTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickWindowTool()
+        Click(5, 0.05)
+        bld.Elements.OfType(Of Architectural.Elements.Window).Single.LocalShading = prjh.LocalShadings.Single
+        ClickRoomTool()
+        Click(5, 5)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickHeatLoadRibbonTab()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim solarGain = Function() prjh.Rooms().Single.CoolingCalculationResults.Where(Function(c) c.Key = Component.Key.HG_GLASS_SOLAR).Sum(Function(c) c.HourlyValues.Array.Sum)
+        Dim before = solarGain()
+        SelectTreeNode("CoolingLoadTree", "Shadings")
+        Dim grid = FocusedPanelTester.GetControls(Of PropertyGrid).Single
+        TypeDescriptor.GetProperties(grid.SelectedObject)("OverHangProjection").SetValue(grid.SelectedObject, 3.0)
+        ClickCoolingCalculateButton()
+        Assert.AreEqual(3.0, prjh.LocalShadings.Single.OverHangProjection)
+        Assert.IsTrue(before > 0 AndAlso solarGain() < before, $"before {before}, after {solarGain()}")
+    End Sub
+
+    <TestMethod>
     Public Sub ZonePsychrometry_ChartFitsTheDrawing()
         ' The tab shown on a form of its own, so that the panel loads and is laid out: the drawing's
         ' view then holds the whole chart in the control's final shape.

@@ -24,6 +24,9 @@ Namespace Elements
 
         Public Sub New(code As String, name As String, owner As String, project As HeatingProject)
             MyBase.New(code, name, owner, project)
+            AddHandler _CoolingCalculationResults.AddedItem, AddressOf _CoolingCalculationResults_AddedItem
+            AddHandler _CoolingCalculationResults.RemovedItem, AddressOf _CoolingCalculationResults_RemovedItem
+            Initialize()
         End Sub
 
         ''' <summary>

@@ -89,7 +89,7 @@ Partial Public Class pnlCoolingLoad
             Case NodeType.Schedules
                 Return New pnlProjectSchedules(_Project)
             Case NodeType.Shadings
-                Return New PropertyGrid With {.SelectedObject = _Project.LocalShadings}
+                Return New PropertyGrid With {.SelectedObject = _Project.LocalShadings(0)}
             Case NodeType.PsychrometricChart
                 Return New PropertyGrid With {.SelectedObject = _Project.PsychrometryChartSettings}
             Case NodeType.Flat
