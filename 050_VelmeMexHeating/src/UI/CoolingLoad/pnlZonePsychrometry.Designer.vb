@@ -486,7 +486,7 @@ Partial Class pnlZonePsychrometry
         Me.LabelSymbol2.Name = "LabelSymbol2"
         Me.LabelSymbol2.Size = New System.Drawing.Size(237, 28)
         Me.LabelSymbol2.TabIndex = 163
-        Me.LabelSymbol2.Text = "SHF = RLH/(RSH + RLH)"
+        Me.LabelSymbol2.Text = "SHF = RSH/(RSH + RLH)"
         Me.LabelSymbol2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'LabelSymbol4
