@@ -22,7 +22,9 @@ Imports VelmeMex.Localization
             prjh.Building.OpeningTypes(0), "Pane_Frame_psi", New Architectural.Elements.Symbol(), "InsertionPointX",
             New Architectural.Elements.Annotation(), "TextAlignments.TopLeft", New Architectural.Elements.Roof("", "", "R", Nothing, {}, outline, 0, outline, 30, Nothing, Nothing), "Cat_Analysis",
             New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(), "Sizing.ByUser", New Schedule(), "FirstMonth",
-            New Architectural.Elements.NorthAngle(), "Cat_General", prjh.Building.ConstructionTypes(0), "UMaxRestrictionsCategory.ExternalWall_UT_max"}
+            New Architectural.Elements.NorthAngle(), "Cat_General", prjh.Building.ConstructionTypes(0), "UMaxRestrictionsCategory.ExternalWall_UT_max",
+            New Architectural.Elements.Circle(), "HatchFillColor", New Architectural.Elements.Rectangle(), "BottomLeft",
+            New Architectural.Elements.Polyline(), "Polyline.IsClosed", New Architectural.Elements.ThermalBridge(), "Cat_General"}
         For i = 0 To cases.Length - 1 Step 2
             Dim file = CType(cases(i), DataTypes.IHasResources).ResourceFile
             Assert.IsTrue(ResourceFiles.LoadLocalizedObjectInfo(file, "English").ContainsKey(CStr(cases(i + 1))), file)
