@@ -76,6 +76,48 @@ Public Class Sketches
     End Sub
 
     <TestMethod()>
+    Public Sub HydronicNetworkTab_EscapeEndsPanAndZoomWindow()
+        Abbreviations.TestInitialize()
+        Abbreviations.AddManifold(0, 0)
+        Dim pnl As New VelmeMex.Piping.UI.pnlHydronicNetwork(CType(TestBed.Current.project, HeatingProject))
+        Using f As New System.Windows.Forms.Form
+            f.Controls.Add(pnl)
+            f.Show()
+            pnl.Action("refresh")
+            Dim vd = CType(pnl.Controls.Find("vdHydronic", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
+            Dim layout = vd.ActiveDocument.ActiveLayOut
+            ' The user's mouse on the drawing, as the control receives it; Esc goes to the control that has the keyboard.
+            Dim send = Sub(handler As String, e As EventArgs, c As System.Windows.Forms.Control) GetType(System.Windows.Forms.Control).GetMethod(handler, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(c, {e})
+            Dim focused = Function()
+                              Dim controls As New Stack(Of System.Windows.Forms.Control)({f})
+                              While controls.Count > 0
+                                  Dim c = controls.Pop()
+                                  If c.Focused Then Return c
+                                  For Each child As System.Windows.Forms.Control In c.Controls
+                                      controls.Push(child)
+                                  Next
+                              End While
+                              Return f
+                          End Function
+            Dim escape = Sub() send("OnKeyDown", New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Escape), focused())
+            Dim left = Function(x As Integer) New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, x, x, 0)
+            Dim center = layout.ViewCenter, size = layout.ViewSize
+            ' Pan, Esc, then a left drag; Zoom window, its first pick, Esc, then a second pick.
+            pnl.Action("Pan")
+            escape()
+            send("OnMouseDown", left(100), vd)
+            send("OnMouseMove", left(150), vd)
+            send("OnMouseUp", left(150), vd)
+            pnl.Action("ZoomWindow")
+            send("OnMouseUp", left(100), vd)
+            escape()
+            send("OnMouseUp", left(200), vd)
+            Assert.IsTrue(center.AreEqual(layout.ViewCenter))
+            Assert.AreEqual(size, layout.ViewSize, 0.000001)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub FCU_InARoom_IsSelectedByAClick()
         Abbreviations.TestInitialize()
         Dim room = Architectural.Tests.Abbreviations.AddRoom(New Point(-2, -2, 0, -1, -1))

@@ -71,6 +71,9 @@ namespace VectorDraw.Professional.vdObjects
         /// <summary>The first corner picked for "ZoomW".</summary>
         internal gPoint WindowCorner;
 
+        /// <summary>Starts a view command waiting for picks; the control takes the keyboard, so that Esc reaches it.</summary>
+        internal void StartViewCommand(string name) { ViewCommand = name; WindowCorner = null; ActionControl?.Focus(); }
+
         /// <summary>Raised before a user action starts; a handler may cancel it.</summary>
         public event ActionStartEventHandler ActionStart;
 
@@ -103,8 +106,8 @@ namespace VectorDraw.Professional.vdObjects
 
     public partial class vdActionUtility
     {
-        /// <summary>Pan: a left drag on the drawing control moves the view until a right click ends it.</summary>
-        public StatusCode getUserPan() { _doc.ViewCommand = "Pan"; return StatusCode.Success; }
+        /// <summary>Pan: a left drag on the drawing control moves the view until a right click or Esc ends it.</summary>
+        public StatusCode getUserPan() { _doc.StartViewCommand("Pan"); return StatusCode.Success; }
     }
 
     public partial class vdPrint
@@ -203,7 +206,7 @@ namespace VectorDraw.Professional.ActionUtilities
         public static bool ZoomIn_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(0.5); return doc != null; }
         public static bool ZoomOut_Ex(vdDocument doc) { doc?.ActiveLayOut.ZoomScale(2); return doc != null; }
         /// <summary>Zoom window: the next two left clicks on the drawing control are the window's corners.</summary>
-        public static bool ZoomW_Ex(vdDocument doc) { if (doc == null) return false; doc.ViewCommand = "ZoomW"; doc.WindowCorner = null; return true; }
+        public static bool ZoomW_Ex(vdDocument doc) { if (doc == null) return false; doc.StartViewCommand("ZoomW"); return true; }
         public static bool ZoomP_Ex(vdDocument doc) { return doc != null && doc.ActiveLayOut.ZoomPrevious(); }
         /// <summary>
         /// Prints the active layout as its printer is set: the print dialog chooses the printer;

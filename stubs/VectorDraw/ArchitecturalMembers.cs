@@ -297,8 +297,8 @@ namespace VectorDraw.Professional.vdObjects
         }
         /// <summary>Regenerates every figure: nothing is cached here.</summary>
         public void RegenAll() { }
-        /// <summary>Pan: a left drag on the drawing control moves the view until a right click or Cancel ends it.</summary>
-        public bool Pan() { _doc.ViewCommand = "Pan"; return true; }
+        /// <summary>Pan: a left drag on the drawing control moves the view until a right click, Esc or Cancel ends it.</summary>
+        public bool Pan() { _doc.StartViewCommand("Pan"); return true; }
     }
 
     public partial class vdActionUtility

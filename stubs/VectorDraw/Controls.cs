@@ -4,8 +4,8 @@
 // Plain WinForms controls holding a document. The drawing control paints the active layout's
 // figures through its view (FigurePainter), turns the mouse pixel into the drawing point of the
 // running action before it raises a mouse event, zooms on the wheel, pans on a middle drag (and a
-// left drag while Pan runs), takes the two picks of a zoom window and shows the document's
-// ToolTipText in a tooltip beside the cursor.
+// left drag while Pan runs), takes the two picks of a zoom window, ends Pan and zoom window on Esc
+// and shows the document's ToolTipText in a tooltip beside the cursor.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -226,6 +226,13 @@ namespace VectorDraw.Professional.Control
                 Invalidate();
             }
             if (!c) base.OnMouseWheel(e);
+        }
+
+        /// <summary>Esc ends the view command waiting for picks (pan, zoom window), as the engine's running command ends.</summary>
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Escape && _document != null) { _panFrom = null; _document.CommandAction.Cancel(); }
+            base.OnKeyDown(e);
         }
 
         protected override void OnMouseLeave(EventArgs e)

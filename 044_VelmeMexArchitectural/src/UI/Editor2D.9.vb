@@ -88,11 +88,12 @@ Partial Public NotInheritable Class Editor2D
 
 
   ''' <summary>
-  ''' Tool names activate a tool. Everything else is matched in lowercase, while Case Else re-raises
-  ''' the command with its original casing.
+  ''' Tool names activate a tool; pan goes through Action, which also starts the engine's pan.
+  ''' Everything else is matched in lowercase, while Case Else re-raises the command with its
+  ''' original casing.
   ''' </summary>
   Private Sub GenericEventHandler(cmd As String, ByRef arg As Object)
-    If ToolNames.Contains(cmd.ToLowerInvariant) Then
+    If ToolNames.Contains(cmd.ToLowerInvariant) AndAlso cmd.ToLowerInvariant <> "pan" Then
       ActivateTool(cmd.ToLowerInvariant, Nothing)
     Else
 

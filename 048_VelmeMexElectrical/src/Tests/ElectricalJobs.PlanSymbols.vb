@@ -348,6 +348,31 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>The Building model's right-click Pan pans the plan by a left drag, as F5 does, until Esc ends it.</summary>
+        <TestMethod()> Public Sub ContextMenuPanMovesThePlanByADragUntilEscape()
+            ClickToolAt("ArrowTool", Nothing)
+            Dim pnl = CType(frm.FocusedPanel, Architectural.UI.pnlBuildingModel)
+            Dim plan = pnl.GetVdFramedControl().BaseControl
+            Dim layout = plan.ActiveDocument.ActiveLayOut
+            ' A left drag of 50 pixels to the right on the plan, as the control receives it.
+            Dim drag = Sub()
+                           For Each handler In {"OnMouseDown", "OnMouseMove", "OnMouseUp"}
+                               GetType(Control).GetMethod(handler, System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(plan, {New MouseEventArgs(MouseButtons.Left, 1, If(handler = "OnMouseDown", 100, 150), 100, 0)})
+                           Next
+                       End Sub
+            Dim showHelp = Applications.Application.Current.Settings.MessageSettings.Show2DPanMessage
+            Applications.Application.Current.Settings.MessageSettings.Show2DPanMessage = False
+            pnl.ClickContextMenuItem("Pan")
+            Applications.Application.Current.Settings.MessageSettings.Show2DPanMessage = showHelp
+            Dim x = layout.ViewCenter.x
+            drag()
+            Assert.AreEqual(x - 50 * layout.PixelSize, layout.ViewCenter.x, 0.000001)
+            frm.ProcessKeyStroke(False, False, False, Keys.Escape)
+            x = layout.ViewCenter.x
+            drag()
+            Assert.AreEqual(x, layout.ViewCenter.x, 0.000001)
+        End Sub
+
         ''' <summary>The tooltip the tools set on the plan's document (a cable route's, hovered) shows over the plan, and goes when cleared.</summary>
         <TestMethod()> Public Sub PlanShowsTheDocumentsTooltip()
             Using host As New Form, plan As New HoveredPlan With {.Dock = DockStyle.Fill}
