@@ -221,7 +221,12 @@ namespace Infragistics.Win.UltraWinEditors
         public new ValueListItemsCollection Items { get { return _list.ValueListItems; } }
         public ValueList ValueList { get { return _list; } }
         public new object SelectedItem { get { var i = SelectedIndex; return i >= 0 && i < _list.ValueListItems.Count ? _list.ValueListItems[i] : null; } set { SelectedIndex = value == null ? -1 : _list.ValueListItems.IndexOf(value as ValueListItem); } }
-        public object Value { get { return (SelectedItem as ValueListItem)?.DataValue; } set { var i = _list.FindByDataValue(value); SelectedIndex = i == null ? -1 : _list.ValueListItems.IndexOf(i); } }
+        /// <summary>The chosen item's data value; in DropDown style typed text is the value unless it is an item's text.</summary>
+        public object Value
+        {
+            get { var i = base.SelectedItem as ValueListItem; int k = -1; return base.DropDownStyle != ComboBoxStyle.DropDown || (i != null && i.DisplayText == Text) ? i?.DataValue : Text.Length == 0 ? null : _list.GetValue(Text, ref k); }
+            set { var i = _list.FindByDataValue(value); SelectedIndex = i == null ? -1 : _list.ValueListItems.IndexOf(i); if (i == null && base.DropDownStyle == ComboBoxStyle.DropDown) Text = value?.ToString() ?? ""; }
+        }
         /// <summary>DropDownList (1) lets only the list's items be chosen; DropDown (0) also takes typed text.</summary>
         public new Infragistics.Win.DropDownStyle DropDownStyle
         {
@@ -235,7 +240,7 @@ namespace Infragistics.Win.UltraWinEditors
         public event EventHandler ValueChanged;
         bool _syncing;
         /// <summary>Refills the shown list from the value list, keeping the value chosen (no ValueChanged).</summary>
-        public void Sync() { var v = (base.SelectedItem as ValueListItem)?.DataValue; _syncing = true; try { base.Items.Clear(); foreach (var i in _list.ValueListItems) base.Items.Add(i); Value = v; } finally { _syncing = false; } }
+        public void Sync() { var v = Value; _syncing = true; try { base.Items.Clear(); foreach (var i in _list.ValueListItems) base.Items.Add(i); Value = v; } finally { _syncing = false; } }
         protected override void OnDropDown(EventArgs e) { Sync(); base.OnDropDown(e); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Sync(); }
         protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); if (!_syncing) ValueChanged?.Invoke(this, e); }

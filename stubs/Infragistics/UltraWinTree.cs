@@ -601,6 +601,8 @@ namespace Infragistics.Win.UltraWinTree
             set
             {
                 if (_activeCell == value) return;
+                // Another cell's activation ends the edit of the active one, keeping its value.
+                if (_activeCell != null && _activeCell.IsInEditMode && !ExitCellEdit(_activeCell, false)) return;
                 // The cell's node is activated first, so BeforeCellActivate sees it as the active node.
                 if (value != null) { ActiveNode = value.Node; var e = new BeforeCellActivateEventArgs(value); BeforeCellActivate?.Invoke(this, e); if (e.Cancel) return; }
                 _activeCell = value;
@@ -699,6 +701,8 @@ namespace Infragistics.Win.UltraWinTree
         }
         internal bool ExitCellEdit(UltraTreeNodeCell cell, bool cancel)
         {
+            // The editor's value is what its control over the cell holds: typed text, or a combo's item or typed text.
+            if (cell == EditedCell) { if (_editControl == _textBox) cell.EditorResolved.Value = _textBox.Text; else if (_editControl is UltraWinEditors.UltraComboEditor combo) cell.EditorResolved.Value = combo.Value; }
             var e = new BeforeCellExitEditModeEventArgs(cell, cancel, false) { ApplyChanges = !cancel };
             BeforeCellExitEditMode?.Invoke(this, e);
             if (e.Cancel) return false;
@@ -802,7 +806,6 @@ namespace Infragistics.Win.UltraWinTree
         {
             var cell = EditedCell;
             if (cell == null || e.Handled || (e.KeyCode != Keys.Enter && e.KeyCode != Keys.Escape)) return;
-            if (sender == _textBox) cell.EditorResolved.Value = _textBox.Text;
             e.Handled = e.SuppressKeyPress = true;
             ExitCellEdit(cell, e.KeyCode == Keys.Escape);
         }
@@ -810,7 +813,6 @@ namespace Infragistics.Win.UltraWinTree
         {
             var cell = EditedCell;
             if (cell == null) return;
-            if (sender == _textBox) cell.EditorResolved.Value = _textBox.Text;
             _leaving = true;
             try { ExitCellEdit(cell, false); } finally { _leaving = false; }
         }

@@ -30,6 +30,33 @@ Namespace XControls.Tests
     End Sub
 
     ''' <summary>
+    ''' A combo of DropDown style (a room's name, among the room types) keeps a name typed into it
+    ''' when Return ends the edit.
+    ''' </summary>
+    <TestMethod()> Public Sub TypedNameInADropDownComboIsKept()
+        Dim obj As New ObjWithProperty(Of String)("Living room")
+        Dim prop As New PropertiesGrid.PropData("MyProperty", False, "Name", eControlType:=PropertiesGrid.EditorTypes.Combobox) With {.ComboBoxStyle = ComboBoxStyle.DropDown}
+        prop.ComboBoxItems.Add(New XComboItem("Living room", "Living room"))
+        prop.ComboBoxItems.Add(New XComboItem("Kitchen", "Kitchen"))
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Dock = DockStyle.Fill}
+        grid.InitializeProperties({prop})
+        grid.Source = obj
+        Using form As New Form
+            form.Controls.Add(grid)
+            form.Show()
+            Application.DoEvents()
+            Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+            Dim node = CType(tree, System.Windows.Forms.TreeView).Nodes.Cast(Of TreeNode).Single(Function(n) CType(n.Tag, UltraTreeNode).Key = "MyProperty")
+            GetType(System.Windows.Forms.TreeView).GetMethod("OnNodeMouseClick", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(tree, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, node.Bounds.Right - 2, node.Bounds.Top + 2)})
+            Dim combo = tree.Controls.OfType(Of System.Windows.Forms.ComboBox).Single()
+            combo.Text = "Office A"
+            ' Return pressed in the combo, as the control raises it.
+            GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(combo, {New KeyEventArgs(Keys.Enter)})
+        End Using
+        Assert.AreEqual("Office A", obj.MyProperty)
+    End Sub
+
+    ''' <summary>
     ''' Properties replaced while a value is being edited (a floor added with its cell open): the
     ''' edit ends on the object it was begun on, dropping what was typed, with no exception.
     ''' </summary>
