@@ -403,6 +403,25 @@ Public Class CoolingLoadPanel
     End Sub
 
     <TestMethod>
+    Public Sub ZoneHeatGainsAndCoolingLoads_SumOfItsRooms()
+        ' The zone's 24-hour node shows the zone's table, each hour the sum of its two rooms.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickRoomTool()
+        ClickBoxPoints(20, 0, 10, 10)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim flat = prjh.Flats.Single
+        SelectTreeNode("CoolingLoadTree", $"{flat.guid}#HeatGainsAndCoolingLoads")
+        Dim grid = FocusedPanelTester.GetControls(Of Infragistics.Win.UltraWinGrid.UltraGrid).Single
+        Dim rows = grid.Rows.Select(Function(r) CType(r.ListObject, HourlyComponentTableRow)).ToList
+        Dim sum = prjh.Rooms().Sum(Function(r) r.CoolingCalculationResults.Single(Function(c) c.Month = 7 AndAlso c.Key = Component.Key.HG_INFILT_SENSIBLE).HourlyValues.Array(14))
+        Dim row = rows.Single(Function(r) r.Month = 7 AndAlso r.Key = Component.Key.HG_INFILT_SENSIBLE)
+        Assert.IsTrue(sum > 0 AndAlso row.H15 = sum.ToString("N0") AndAlso rows.Count = flat.CoolingCalculationResults.Count, $"{rows.Count} rows, 15:00 {row.H15}, rooms {sum:N0} {row.Unit}")
+    End Sub
+
+    <TestMethod>
     Public Sub PsychrometricChartSettingsNode()
         ' The node shows the project's chart settings, which the zone psychrometry chart is drawn from.
         ClickRoomTool()

@@ -121,7 +121,8 @@ Partial Public Class pnlCoolingLoad
             Case NodeType.RoomInfiltration
                 Return GetLoadsGrid("GridRoomInfiltration", room, room?.Infiltration, Function() New RoomAir(room, CoolingSettings.AirType.Infiltration))
             Case NodeType.HeatGainsAndCoolingLoads
-                If room IsNot Nothing Then Return GetLoadsGrid("GridRoomHeatGainsAndCoolingLoads", room, Cooling.HourlyComponentExtensions.ToResultRows(room.CoolingCalculationResults, _Project.Units.Unit_Power).ToList, Nothing)
+                Dim results = If(room?.CoolingCalculationResults, flat?.CoolingCalculationResults)
+                If results IsNot Nothing Then Return GetLoadsGrid("GridRoomHeatGainsAndCoolingLoads", room, Cooling.HourlyComponentExtensions.ToResultRows(results, _Project.Units.Unit_Power).ToList, Nothing)
             Case NodeType.NonAirConditionedSpaces
                 Dim list As New pnlRoomsList()
                 list.Initialize(_Project)
@@ -150,11 +151,12 @@ Partial Public Class pnlCoolingLoad
         {"ShadingCoefficient", "N2"}, {"RadiantFraction", "N1"}, {"Watt", "N0"}, {"SensibleWatt", "N0"}, {"LatentWatt", "N0"}}
 
     ''' <summary>
-    ''' A grid of one kind of load of a room, of the columns and groups LoadsGridGroups gives it. A
-    ''' newLoad function makes AddRow and SubtractRow available for the list.
+    ''' A grid of one kind of load of a room (or of a zone's 24-hour results, room Nothing), of the
+    ''' columns and groups LoadsGridGroups gives it. A newLoad function makes AddRow and SubtractRow
+    ''' available for the list.
     ''' </summary>
     Private Function GetLoadsGrid(gridName As String, room As Room, list As IList, newLoad As Func(Of Object)) As Control
-        If room Is Nothing OrElse list Is Nothing Then Return Nothing
+        If list Is Nothing Then Return Nothing
         _LoadsRoom = room
         _LoadsList = list
         _NewLoad = newLoad
