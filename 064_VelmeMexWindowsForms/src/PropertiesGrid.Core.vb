@@ -245,8 +245,10 @@ Partial Public Class PropertiesGrid
             shown = shown.Where(Function(p) p.Visible).ToList
             If _Categorized Then
                 For Each group In shown.GroupBy(Function(p) p.Category)
-                    Dim categoryKey = "Category:" & group.Key
-                    Dim categoryNode = ultraTree1.Nodes.Add(categoryKey)
+                    ' A category node's key starts "C:" (as Infragistics.UltraTree reads it) and its heading is
+                    ' its Name cell, empty for the rows of no category; the node has no text of its own.
+                    Dim categoryKey = "C:" & group.Key
+                    Dim categoryNode = ultraTree1.Nodes.Add(categoryKey, "")
                     categoryNode.Cells("Name").Value = If(String.IsNullOrEmpty(group.First.CategoryCaption), group.Key, group.First.CategoryCaption)
                     categoryNode.Expanded = True
                     For Each p In group

@@ -92,5 +92,15 @@ Namespace Tests
                 Assert.AreEqual("", String.Join(", ", blank.Distinct))
             End Using
         End Sub
+
+        ''' <summary>Libraries -> Circuits heads the columns of a feeder category's feeders from its strings (Made by, not MadeBy).</summary>
+        <TestMethod()> Public Sub CircuitsLibraryHeadsTheFeedersColumns()
+            Using pnl As New Libraries.UI.pnlLibCircuits, f As New Form
+                f.Controls.Add(pnl) : f.Show()
+                pnl.MyTree.SelectedNode = pnl.MyTree.Nodes(0).Nodes(0).Nodes(0)
+                Dim grid = CType(pnl.Controls.Find("GridFeeders", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                Assert.AreEqual("Code|Name|Made by|Create date|Comments", String.Join("|", {"Code", "Name", "MadeBy", "CreateDate", "Comments"}.Select(Function(c) grid.DisplayLayout.Bands(0).Columns(c).Header.Caption)))
+            End Using
+        End Sub
     End Class
 End Namespace

@@ -35,6 +35,10 @@ Namespace Libraries.UI
             _xGridCategories = New XGrid(GridCategories, mode, Application.Current.Language, _Controls.Translations, Me.Name, New Dictionary(Of String, String()) From {{"", {"ID", "Name", "Prefix", "Phases", "Type"}}}, 1)
             _xGridFeeders = New XGrid(GridFeeders, mode, Application.Current.Language, _Controls.Translations, Me.Name, New Dictionary(Of String, String()) From {{"", {"Code", "Name", "MadeBy", "CreateDate", "Comments"}}}, 1)
             _xGridDetails = New XGrid(GridDetails, Grids.GridMode.ReadOnly, Application.Current.Language, _Controls.Translations, Me.Name, New Dictionary(Of String, String()) From {{"", {"Code", "Name"}}}, 1)
+            ' The tree binds the categories' and feeders' grids itself (not through their XGrid), so
+            ' each heads its columns as its layout is made.
+            _xGridCategories.SetInitiateGridMethod(Sub(layout) _xGridCategories.Localize(Application.Current.Language))
+            _xGridFeeders.SetInitiateGridMethod(Sub(layout) _xGridFeeders.Localize(Application.Current.Language))
             _xFavorites = New XGrid(DBGridFavorites, Grids.GridMode.Selection, Application.Current.Language, _Controls.Translations, Me.Name, New Dictionary(Of String, String()) From {{"", {"Description"}}}, 1)
             AddHandler _xFavorites.ChangedData, AddressOf _xFavorites_ChangedData
             _xFavorites.Datasource = _libUserFeeders.Favorites

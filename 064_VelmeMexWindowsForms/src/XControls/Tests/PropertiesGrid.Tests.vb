@@ -147,5 +147,19 @@ Namespace XControls.Tests
         Assert.AreEqual("-", tree.GetNodeByKey("MyProperty").Cells("Value").Text)
     End Sub
 
+    ''' <summary>
+    ''' Sorted into categories, the rows of no category (a feeder's Code) sit under a category node
+    ''' whose heading is blank, not its key.
+    ''' </summary>
+    <TestMethod()> Public Sub RowsOfNoCategoryHaveABlankHeading()
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Categorized = True}
+        grid.InitializeProperties({New PropertiesGrid.PropData("MyProperty", False, "Code", eControlType:=PropertiesGrid.EditorTypes.Text)})
+        grid.Source = New ObjWithProperty(Of String)("F1-1")
+        Dim dashes = New String("-"c, 50)
+        Assert.AreEqual(dashes & vbCrLf & vbCrLf & dashes & vbCrLf & "  Code: F1-1", grid.GetTextualRepresentation())
+        Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), System.Windows.Forms.TreeView)
+        Assert.AreEqual("", tree.Nodes(0).Text)
+    End Sub
+
 End Class
 End Namespace
