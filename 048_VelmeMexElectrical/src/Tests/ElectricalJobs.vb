@@ -428,6 +428,23 @@ Namespace Tests
             Assert.AreEqual("630 kVA", item.NominalValue)
         End Sub
 
+        ''' <summary>A shipped sample, calculated once, sizes every switchgear device of its bill of quantities (none reads "...").</summary>
+        <TestMethod()> Public Sub SampleProjectsCalculatedOnceSizeTheirSwitchgear()
+            For Each name In {"Office building", "Apartment block", "Shooting Academy", "Music school", "Net metering storage", "RitePrice Supermarket"}
+                Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+                IO.File.Copy(Global.VelmeMex.Applications.Application.Current.Folders.StartupPath("sample_projects", name & ".elecproj"), file)
+                Dim result As VelmeMex.Projects.Project.OpenProjectResult
+                Dim opened = CType(VelmeMex.Tests.TestBed.Current.OpenProject(file, result), ElectricalProject)
+                opened.Unlock()
+                IO.File.Delete(file)
+                Using calculate As New UI.frmCalculateAndCheckProject(opened.PPCNode, opened.ElectricalSettings)
+                    calculate.Show()
+                    calculate.Start_Button.PerformClick()
+                End Using
+                Assert.AreEqual("", String.Join(", ", opened.BillOfQuantity.Where(Function(i) i.NominalValue = "...").Select(Function(i) $"{name}: {i.Description}")))
+            Next
+        End Sub
+
         ''' <summary>A material clicked in Libraries -> Switchgear materials gives every brand's picture box its picture, the last ones (SIEMENS, Bravotix) too.</summary>
         <TestMethod()> Public Sub SwitchgearMaterialClickShowsEveryBrandPicture()
             Using pnl As New Libraries.UI.pnlLibSwitchgearMaterials, f As New Form
