@@ -1119,6 +1119,9 @@ namespace Infragistics.Win.UltraWinToolbars
             {
                 if (ts.OverflowButton.Pressed) Dismiss?.Invoke(ts.OverflowButton.DropDown, new object[] { ToolStripDropDownCloseReason.AppClicked });
                 Dismiss?.Invoke(ts, new object[] { ToolStripDropDownCloseReason.AppClicked });
+                // A tool's control is the tool's, shown again on the next build: its host leaves the strip before the
+                // strip is disposed with its items (a disposed host disposes its control).
+                foreach (var h in ts.Items.OfType<ControlToolHost>().ToList()) ts.Items.Remove(h);
             }
             foreach (Control c in Controls.Cast<Control>().ToList()) { Controls.Remove(c); c.Dispose(); }
             int size = 0;
@@ -1157,6 +1160,13 @@ namespace Infragistics.Win.UltraWinToolbars
                     tc.MouseLeave += (s, e) => m.RaiseMouseLeave(tc, null);
                     Controls.Add(tc);
                     size += tc.Height;
+                    // The quick access toolbar: its tools at the right end of the ribbon's top row, the tab headers' row.
+                    var qat = new ToolStrip { Dock = DockStyle.None, GripStyle = ToolStripGripStyle.Hidden, Anchor = AnchorStyles.Top | AnchorStyles.Right, AutoSize = false, Font = Font, Name = "QuickAccessToolbar" };
+                    FillStrip(m, qat.Items, m.Ribbon.QuickAccessToolbar.Tools);
+                    Controls.Add(qat);
+                    qat.PerformLayout(); // Mono's strip measures its items in a layout: its preferred width is theirs after one
+                    qat.Bounds = new Rectangle(Width - qat.PreferredSize.Width, 0, qat.PreferredSize.Width, tc.DisplayRectangle.Top);
+                    qat.BringToFront();
                 }
             }
             if (Dock == DockStyle.Top || Dock == DockStyle.Bottom) Height = size; else if (Dock == DockStyle.Left || Dock == DockStyle.Right) Width = size;
@@ -1195,7 +1205,7 @@ namespace Infragistics.Win.UltraWinToolbars
                     case LabelTool _:
                         item = new ToolStripLabel(t.CaptionResolved, ImageOf(t)); break;
                     case ControlContainerTool cc when cc.Control != null:
-                        item = new ControlToolHost(cc.Control); break;
+                        item = new ControlToolHost(cc); break;
                     case PopupGalleryTool gt:
                         var gdd = new ToolStripDropDownButton(t.CaptionResolved, ImageOf(t));
                         foreach (var gi in gt.Items.Where(x => x.Visible))
@@ -1228,8 +1238,19 @@ namespace Infragistics.Win.UltraWinToolbars
         /// <summary>Hosts a tool's control at its own size: Mono's panel reports no preferred height for the left and right docked parts of the tools' controls.</summary>
         class ControlToolHost : ToolStripControlHost
         {
-            public ControlToolHost(Control c) : base(c) { }
+            readonly ControlContainerTool _tool;
+            public ControlToolHost(ControlContainerTool tool) : base(tool.Control) { _tool = tool; }
             public override Size GetPreferredSize(Size constrainingSize) { return Control.Size; }
+
+            /// <summary>An overflow drop-down, a window of its own, closes without the form's Leave reaching the control: the
+            /// tool's edit ends as the drop-down showing it closes.</summary>
+            protected override void OnParentChanged(ToolStrip oldParent, ToolStrip newParent)
+            {
+                base.OnParentChanged(oldParent, newParent);
+                if (oldParent is ToolStripDropDown o) o.Closed -= EndEdit;
+                if (newParent is ToolStripDropDown n) n.Closed += EndEdit;
+            }
+            void EndEdit(object sender, ToolStripDropDownClosedEventArgs e) { if (Control.ContainsFocus) _tool.Manager?.RaiseAfterToolActivate(_tool, false); }
         }
 
         internal static void FillMenu(UltraToolbarsManager m, ToolStripItemCollection items, ToolsCollection tools)

@@ -156,6 +156,58 @@ Namespace Tests
             Assert.IsTrue(inEdit)
         End Sub
 
+        ''' <summary>A number box of the ribbon's overflow edited, then the overflow closed: the edit ends with it, and Delete deletes the selected socket (the box kept the edit and every Delete was left to it).</summary>
+        <TestMethod()> Public Sub RibbonOverflowClosedAfterABoxEditLeavesDeleteToThePlan()
+            VelmeMex.Applications.MainForms.FormsApplication.MainFormShown = True
+            frm.Show()
+            ClickToolAt("SocketsTool", Nothing)
+            Application.DoEvents()
+            Dim ribbon = frm.Controls.OfType(Of Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea).Single(Function(a) a.Dock = DockStyle.Top).Controls.OfType(Of TabControl).Single
+            Dim strip = ribbon.TabPages("TabModel").Controls.OfType(Of ToolStrip).Single
+            strip.OverflowButton.ShowDropDown()
+            CType(strip.Items("SymbolScale"), ToolStripControlHost).Control.Controls.OfType(Of System.Windows.Forms.NumericUpDown).Single.Focus()
+            Application.DoEvents()
+            strip.OverflowButton.DropDown.Close()
+            Application.DoEvents()
+            CType(frm.FocusedPanel, Architectural.UI.pnlBuildingModel).Editor2dClick(New Point(3, 8, 0))
+            Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
+            ClickToolAt("ArrowTool", New Point(3, 8, 0))
+            frm.ProcessKeyStroke(False, False, False, Keys.Delete)
+            frm.Hide()
+            Assert.IsFalse(PlanProject.Building.Elements.Contains(s))
+        End Sub
+
+        ''' <summary>The sockets tool picked a second time shows its number boxes again, and a scale typed there is the next socket's (the ribbon's rebuild disposed the tool's own box).</summary>
+        <TestMethod()> Public Sub RibbonNumberBoxesShowAgainOnTheToolsNextPick()
+            VelmeMex.Applications.MainForms.FormsApplication.MainFormShown = True
+            frm.Show()
+            ClickToolAt("SocketsTool", Nothing)
+            Application.DoEvents()
+            ClickToolAt("ArrowTool", Nothing)
+            Application.DoEvents()
+            ClickToolAt("SocketsTool", Nothing)
+            Application.DoEvents()
+            Dim ribbon = frm.Controls.OfType(Of Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea).Single(Function(a) a.Dock = DockStyle.Top).Controls.OfType(Of TabControl).Single
+            Dim host = CType(ribbon.TabPages("TabModel").Controls.OfType(Of ToolStrip).Single.Items("SymbolScale"), ToolStripControlHost)
+            host.Control.Controls.OfType(Of System.Windows.Forms.NumericUpDown).Single.Value = 2.5D
+            CType(frm.FocusedPanel, Architectural.UI.pnlBuildingModel).Editor2dClick(New Point(9, 2, 0))
+            frm.Hide()
+            Assert.AreEqual(2.5, PlanProject.Building.Elements.OfType(Of eSymbol).Last.Scale, 0.0001)
+        End Sub
+
+        ''' <summary>The Undo of the ribbon's quick access toolbar (the title bar's tools) takes a placed socket back (the toolbar was never shown).</summary>
+        <TestMethod()> Public Sub QuickAccessUndoTakesThePlacedSocketBack()
+            VelmeMex.Applications.MainForms.FormsApplication.MainFormShown = True
+            frm.Show()
+            ClickToolAt("SocketsTool", New Point(6, 9, 0))
+            Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
+            Application.DoEvents()
+            Dim qat = frm.Controls.OfType(Of Infragistics.Win.UltraWinToolbars.UltraToolbarsDockArea).Single(Function(a) a.Dock = DockStyle.Top).Controls.OfType(Of ToolStrip).Single(Function(t) t.Name = "QuickAccessToolbar")
+            qat.Items("Undo").PerformClick()
+            frm.Hide()
+            Assert.IsFalse(PlanProject.Building.Elements.Contains(s))
+        End Sub
+
         <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
