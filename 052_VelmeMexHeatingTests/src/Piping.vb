@@ -927,4 +927,21 @@ Imports VectorDraw.Professional.vdObjects
         Dim route = CType(TestBed.Current.project, HeatingProject).PipeRoutes.Single
         Assert.AreSame(fcu, route.FromElement)
     End Sub
+
+    <TestMethod()>
+    Public Sub LoopPipe_StartsOnAManifoldsSecondaryPort_AndClosesThroughARadiator()
+        TestInitialize()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Dim radiator = Abbreviations.AddRadiator(3, 0)
+        Abbreviations.ClickSinglePipeTool()
+        ' The manifold's supply outlet, a bend, the radiator, a bend and back to the manifold.
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsSupplyPoint)
+        Architectural.Tests.Abbreviations.Click(1.5, 1)
+        Architectural.Tests.Abbreviations.Click(radiator.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).Single.RefSupplyPoint)
+        Architectural.Tests.Abbreviations.Click(1.5, -1)
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsReturnPoint)
+        Dim route = Abbreviations.prjh.PipeRoutes.Single
+        Assert.AreEqual(VelmeMex.Piping.Elements.PipeRoute.RouteTypes.LoopCircuit, route.RouteType)
+        Assert.AreEqual("MNF1, RAD1, SP1, SP2", Architectural.Tests.Abbreviations.bld.TakeSnapshot.ElementNames)
+    End Sub
 End Class

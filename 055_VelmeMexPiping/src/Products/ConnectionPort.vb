@@ -53,8 +53,10 @@ Namespace Products
             InSpigot = FanCoilUnitPlenumBox
             Primary = 27
             Secondary
-            FloorHeating
-            normal
+            ' An underfloor circuit's ports, which the pipe tools and the connection table call
+            ' floor heating ports, are flow meter ports.
+            FloorHeating = FlowMeter
+            normal = 30
             cHeatingOut
             cHeatingIn
             Unknown

@@ -354,11 +354,19 @@ Namespace Tools
         Protected Overridable Sub InitializeAnchorPoints()
             ' A flexible air duct's anchors are the unconnected single ports (the plenum spigots) of
             ' the active floor's pipe-connectable elements, which its handler's snap test offers.
+            ' The water pipe tools' anchors are the supply (or hot) halves of the unconnected port
+            ' pairs, each knowing its partner (RefPoint): a loop or branch starts at a manifold's
+            ' secondary port and closes on its partner, and leaves an emitter from the partner of
+            ' the port it reached. A manifold's primary ports take the heat source's pipes.
             _AnchorPoints.Clear()
-            If _PipeType <> PipeTypes.FlexibleAirDuct Then Return
-            _AnchorPoints.AddRange((From item As Element In Building.Elements
-                                    Where item.Floor Is Building.ActiveFloor).OfType(Of IPipeConnectableElement).
-                                   SelectMany(Function(e) e.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single)))
+            Dim elements = (From item As Element In Building.Elements
+                            Where item.Floor Is Building.ActiveFloor).OfType(Of IPipeConnectableElement)
+            If _PipeType = PipeTypes.FlexibleAirDuct Then
+                _AnchorPoints.AddRange(elements.SelectMany(Function(e) e.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Single)))
+            Else
+                _AnchorPoints.AddRange(elements.SelectMany(Function(e) e.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired)).
+                                       Where(Function(p) p.IsDoublePipePoint AndAlso p.ElementType <> ConnectionPort.ConnectionTypes.FlatManifold_PrimaryPorts).Select(Function(p) p.RefPointA))
+            End If
         End Sub
         Friend Sub ResetDrawingProperties()
             _Points.Clear()
