@@ -46,6 +46,40 @@ Imports VelmeMex.Applications
 		Assert.AreEqual(0, Abbreviations.prjh.Rooms.Count)
 	End Sub
 
+	''' <summary>
+	''' With Auto off, four corners, a right click on the last one, which opens the tool's menu, and its
+	''' Finish make the room of the four corners: the right click adds no point (it added the last
+	''' corner again, and the outline was refused as overlapping). Undo removes the room.
+	''' </summary>
+	<TestMethod()> Sub AddRoom_FourClicksRightClickFinish_RoomOfTheFourCorners()
+		VelmeMex.Tests.Abbreviations.Reset()
+		Dim tool = Architectural.Tests.Abbreviations.ClickRoomTool()
+		If tool.AutoDetectRooms Then VelmeMex.Tests.Abbreviations.ClickRibbonButton("AutoDetectRooms")
+		Architectural.Tests.Abbreviations.Click({0.0, 0.0}, {5.0, 0.0}, {5.0, 5.0}, {0.0, 5.0})
+		Architectural.Tests.Abbreviations.pnl.Editor2dClick(0.0, 5.0, MouseButtons.Right)
+		' Closes the refused outline's dialog, should it show.
+		Dim refused = False
+		Dim timer As New Timer With {.Interval = 100}
+		AddHandler timer.Tick, Sub()
+								   Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of Architectural.UI.frmRoomPolylineInvalidPoints).FirstOrDefault
+								   If frm Is Nothing OrElse Not frm.Visible Then Return
+								   refused = True
+								   frm.Close()
+							   End Sub
+		timer.Start()
+		Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+		timer.Stop()
+
+		Assert.IsFalse(refused)
+		Assert.AreEqual(1, Architectural.Tests.Abbreviations.bld.Rooms.Count)
+		Dim room = Architectural.Tests.Abbreviations.bld.Rooms.Last
+		Assert.AreEqual(4, room.Polyline.Vertexes.Count)
+		Assert.AreEqual(25.0, room.Area, 0.001)
+
+		VelmeMex.Tests.Abbreviations.PressUndoKey()
+		Assert.AreEqual(0, Architectural.Tests.Abbreviations.bld.Rooms.Count)
+	End Sub
+
 	<TestMethod()> Sub AddRoomInFloor_DeleteFloor_RoomShouldBeDeleted()
 		VelmeMex.Tests.Abbreviations.Reset()
 		' The floor is added first so that the room is drawn on it.

@@ -592,8 +592,9 @@ Namespace Tools
 
         Public Overrides Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean)
             MyBase.MouseUp(e, cancel)
-            ' Pan and zoom actions add no points.
-            If ViewAction Then Exit Sub
+            ' Pan and zoom actions add no points, nor does a click the base class cancelled (the
+            ' right click that opens the context menu, or the click that closes it).
+            If ViewAction OrElse cancel Then Exit Sub
             Dim p = CType(GetCurrentPoint(), aPoint)
             If _AutoDetectRooms Then
 
