@@ -80,6 +80,27 @@ Imports VelmeMex.Applications
 		Assert.AreEqual(0, Architectural.Tests.Abbreviations.bld.Rooms.Count)
 	End Sub
 
+	''' <summary>An L-shaped outline drawn by hand makes its room: the outline's check counts only crossings of its sides, not of their extensions.</summary>
+	<TestMethod()> Sub AddRoom_LShapedOutline_RoomOfItsSixCorners()
+		VelmeMex.Tests.Abbreviations.Reset()
+		Dim tool = Architectural.Tests.Abbreviations.ClickRoomTool()
+		If tool.AutoDetectRooms Then VelmeMex.Tests.Abbreviations.ClickRibbonButton("AutoDetectRooms")
+		Dim refused = False
+		Dim timer As New Timer With {.Interval = 100}
+		AddHandler timer.Tick, Sub()
+								   Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of Architectural.UI.frmRoomPolylineInvalidPoints).FirstOrDefault
+								   If frm Is Nothing OrElse Not frm.Visible Then Return
+								   refused = True
+								   frm.Close()
+							   End Sub
+		timer.Start()
+		Architectural.Tests.Abbreviations.Click({0.0, 0.0}, {6.0, 0.0}, {6.0, 3.0}, {3.0, 3.0}, {3.0, 6.0}, {0.0, 6.0}, {0.0, 0.0})
+		timer.Stop()
+
+		Assert.IsFalse(refused)
+		Assert.AreEqual(27.0, Architectural.Tests.Abbreviations.bld.Rooms.Single.Area, 0.001)
+	End Sub
+
 	<TestMethod()> Sub AddRoomInFloor_DeleteFloor_RoomShouldBeDeleted()
 		VelmeMex.Tests.Abbreviations.Reset()
 		' The floor is added first so that the room is drawn on it.

@@ -390,7 +390,7 @@ Namespace Tools
                         Dim l1 As Line = lines.Item(index1)
                         Dim l2 As Line = lines.Item(index2)
                         Dim p As Point = Nothing
-                        If l1.Intersects(l2, p, True) Then
+                        If l1.Intersects(l2, p, True, Line.IntersectionType.NoExtend) Then
                             If Not Point.ListContainsSame(polyline.Points, p) Then
                                 intersectedPoints.Add(p)
                                 invalidPoints.Add(p)
