@@ -82,6 +82,14 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub PolylineTool_RightClickOpensItsMenuAndAddsNoPoint()
+      ClickTool("Polyline")
+      Click({0.0, 0.0}, {5.0, 0.0}, {5.0, 4.0})
+      pnl.Editor2dClick(2.0, 3.0, MouseButtons.Right)
+      Assert.AreEqual(3, CType(pnl.ActiveTool, Tools.PolylineTool).Points.Count)
+    End Sub
+
+    <TestMethod>
     Public Sub EnvelopeTab_AddsAConstructionTypeToTheProject()
       Dim count = bld.ConstructionTypes.Count
       VelmeMex.Tests.Abbreviations.ClickRibbonTab("TabBuildingEnvelope")

@@ -441,7 +441,9 @@ Namespace Tools
 
         Public Overrides Sub MouseUp(e As MouseEventArgs, ByRef cancel As Boolean)
             MyBase.MouseUp(e, cancel)
-            If ViewAction Then Exit Sub
+            ' A click the base class cancelled (the right click that opens the menu, or the click
+            ' that closes it) adds, deletes or places no vertex.
+            If ViewAction OrElse cancel Then Exit Sub
             Dim pt As Elements.aPoint = GetCurrentPoint()
             Select Case _mode
                 Case Modes.AddVertex
