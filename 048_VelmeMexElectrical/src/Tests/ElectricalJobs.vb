@@ -465,6 +465,50 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>Libraries -> Circuits: a shipped feeder pasted twice into the user's category, Remove duplicates (answered Yes) keeps one of the two.</summary>
+        <TestMethod()> Public Sub CircuitsLibraryRemovesAPastedDuplicate()
+            Using pnl As New Libraries.UI.pnlLibCircuits, f As New Form, timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                f.Controls.Add(pnl) : f.Show()
+                Dim feeder = Feeders.SharedLib.FeederCategories.SelectMany(Function(c) c.Feeders).First
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(feeder, pnl.MyTree.Nodes)
+                pnl.Action("copy")
+                Dim userCategory = pnl.MyTree.Nodes(1).Nodes.Cast(Of TreeNode).SelectMany(Function(v) v.Nodes.Cast(Of TreeNode)).First(Function(n) CType(n.Tag, FeederCategory).ID = feeder.Category.ID)
+                Dim category = DirectCast(userCategory.Tag, FeederCategory)
+                For i = 1 To 2
+                    pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(category, pnl.MyTree.Nodes)
+                    pnl.Action("paste")
+                Next
+                Assert.AreEqual(2, category.Feeders.Count)
+                ' Answers the message boxes: Yes to removing the duplicates, then OK.
+                AddHandler timer.Tick, Sub()
+                                           Dim box = System.Windows.Forms.Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(m) m.GetType.Name = "MessageBoxForm")
+                                           If box IsNot Nothing Then box.AcceptButton.PerformClick()
+                                       End Sub
+                timer.Start()
+                pnl.Action("removeduplicates")
+                Assert.AreEqual(1, category.Feeders.Count)
+            End Using
+        End Sub
+
+        ''' <summary>Libraries -> Circuits: a user feeder renamed in the tree (F2) keeps its new name on the tree after undo and redo, as the feeders' grid shows it.</summary>
+        <TestMethod()> Public Sub CircuitsLibraryTreeShowsTheRenamedFeeder()
+            Using pnl As New Libraries.UI.pnlLibCircuits, f As New Form
+                f.Controls.Add(pnl) : f.Show()
+                Dim category = pnl.MyTree.Nodes(1).Nodes.Cast(Of TreeNode).SelectMany(Function(v) v.Nodes.Cast(Of TreeNode)).First.Tag
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(category, pnl.MyTree.Nodes)
+                pnl.Action("addfeeder")
+                Dim cmd As Undo.Command = Nothing
+                AddHandler pnl.DataChanged, Sub(c, sender) cmd = c
+                pnl.MyTree.SelectedNode.BeginEdit()
+                pnl.MyTree.Controls.OfType(Of TextBox).Single.Text = "Kitchen sockets"
+                pnl.MyTree.SelectedNode.EndEdit(False)
+                cmd.Unexecute()
+                cmd.Execute(True)
+                Dim feeder = DirectCast(pnl.MyTree.SelectedNode.Tag, Feeder)
+                Assert.AreEqual("Kitchen sockets|Kitchen sockets", feeder.Name & "|" & pnl.MyTree.SelectedNode.Text)
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub InspectionProtocolOpensWithItsMeasurementForm()
             Dim panel = VelmeMex.Tests.TestBed.Current.mainForm.SetPanel(GetType(Installations.UI.pnlInspectionProtocol).Name).Result
             Assert.IsInstanceOfType(panel, GetType(Installations.UI.pnlInspectionProtocol))

@@ -140,7 +140,8 @@ Partial Public Class pnlLibCircuits
     Private Sub RemoveDuplicatesFromCategories(FeederCategories As IList(Of FeederCategory))
         For Each cat As FeederCategory In FeederCategories
             Dim lstWithDuplicates As New List(Of Feeder)
-            For Each feed As Feeder In cat.Feeders
+            ' The scan walks a copy: each read of Feeders sorts the list, which ends a running enumeration of it.
+            For Each feed As Feeder In cat.Feeders.ToArray
                 ' Circuits already flagged as duplicates are not scanned again against the rest.
                 If lstWithDuplicates.Contains(feed) Then Continue For
                 For Each feed2 As Feeder In cat.Feeders

@@ -110,7 +110,7 @@ Namespace Libraries.UI
                         Dim cNode = vNode.Nodes.Add(fc.Name)
                         cNode.Tag = fc
                         For Each f In fc.Feeders
-                            Dim fNode = cNode.Nodes.Add(f.Code)
+                            Dim fNode = cNode.Nodes.Add(f.Name)
                             fNode.Tag = f
                         Next
                     Next
@@ -150,7 +150,7 @@ Namespace Libraries.UI
         Private Sub RemoveFeeder()
             Dim f = ActiveFeeder
             If f Is Nothing OrElse Not CanChangeSelection OrElse f.Category Is Nothing Then Return
-            If MessageBox.Show(String.Format("{0} {1}?", SimpleLocalization.L("Delete", "Διαγραφή"), f.Code), Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
+            If MessageBox.Show(String.Format("{0} {1}?", SimpleLocalization.L("Delete", "Διαγραφή"), f.Name), Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
             Dim cat = f.Category
             Dim cmd As New Command(UndoableChange.RemoveFromList(f, cat.Feeders, Nothing, "", -1), _Controls.GetString("%%DeleteFeeder%%"), AddressOf LoadTreeAndSelect, cat)
             cmd.Execute(False)
@@ -219,14 +219,14 @@ Namespace Libraries.UI
                     _toolSet.Ribbon.AddTabs(tab)
                     Dim grp As New RibbonGroup("GroupCircuits", _Controls.GetString("GroupCircuits"))
                     grp.AddTool(New Button("AddFeeder", _Controls.GetString("ToolAddFeeder"), "", "Common\Add.png", "Common\Add32.png", Tool.ToolSize.Large))
-                    grp.AddTool(New Button("RemoveFeeder", "", _Controls.GetString("ToolRemoveFeeder"), "Common\Delete.png", "Common\Delete.png", Tool.ToolSize.Normal))
-                    grp.AddTool(New Button("AddToFavorites", "", _Controls.GetString("ToolAddToFavorites"), "Common\star_16.png", "Common\star_16.png", Tool.ToolSize.Normal))
-                    grp.AddTool(New Button("RemoveFavorite", "", _Controls.GetString("ToolRemoveFavorite"), "Common\star_delete_16.png", "Common\star_delete_16.png", Tool.ToolSize.Normal))
+                    grp.AddTool(New Button("RemoveFeeder", _Controls.GetString("ToolRemoveFeeder"), "", "Common\Delete.png", "Common\Delete.png", Tool.ToolSize.Normal))
+                    grp.AddTool(New Button("AddToFavorites", _Controls.GetString("ToolAddToFavorites"), "", "Common\star_16.png", "Common\star_16.png", Tool.ToolSize.Normal))
+                    grp.AddTool(New Button("RemoveFavorite", _Controls.GetString("ToolRemoveFavorite"), "", "Common\star_delete_16.png", "Common\star_delete_16.png", Tool.ToolSize.Normal))
                     Dim grpLib As New RibbonGroup("GroupLibrary", _Controls.GetString("GroupLibrary"))
-                    grpLib.AddTool(New Button("ImportLibrary", "", _Controls.GetString("ToolImportLibrary"), "Common\LibraryBrowse16.png", "Common\LibraryBrowse16.png", Tool.ToolSize.Normal))
-                    grpLib.AddTool(New Button("ExportLibrary", "", _Controls.GetString("ToolExportLibrary"), "Common\LibrarySave16.png", "Common\LibrarySave16.png", Tool.ToolSize.Normal))
-                    grpLib.AddTool(New Button("RemoveDuplicates", "", _Controls.GetString("ToolRemoveDuplicates"), "Common\mouse-select.png", "Common\mouse-select.png", Tool.ToolSize.Normal))
-                    tab.AddGroups(grp, grpLib)
+                    grpLib.AddTool(New Button("ImportLibrary", _Controls.GetString("ToolImportLibrary"), "", "Common\LibraryBrowse16.png", "Common\LibraryBrowse16.png", Tool.ToolSize.Normal))
+                    grpLib.AddTool(New Button("ExportLibrary", _Controls.GetString("ToolExportLibrary"), "", "Common\LibrarySave16.png", "Common\LibrarySave16.png", Tool.ToolSize.Normal))
+                    grpLib.AddTool(New Button("RemoveDuplicates", _Controls.GetString("ToolRemoveDuplicates"), "", "Common\mouse-select.png", "Common\mouse-select.png", Tool.ToolSize.Normal))
+                    tab.AddGroups(grp, grpLib, RibbonGroups.GetLibraryViewGroup(Application.Current.Language))
                 End If
                 Return _toolSet
             End Get
@@ -234,6 +234,7 @@ Namespace Libraries.UI
 
         Public Sub UpdateMyToolset(toolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
             ToolSet.UpdateToolState(toolKey, e)
+            If toolKey = "ViewFavorites" Then SplitLibrariesFavorites.Panel2Collapsed = Not DirectCast(ToolSet.GetTool("ViewFavorites"), StateButton).Checked
             EnableDisableTools()
         End Sub
 
