@@ -505,7 +505,7 @@ Namespace Tests
                 cmd.Unexecute()
                 cmd.Execute(True)
                 Dim feeder = DirectCast(pnl.MyTree.SelectedNode.Tag, Feeder)
-                Assert.AreEqual("Kitchen sockets|Kitchen sockets", feeder.Name & "|" & pnl.MyTree.SelectedNode.Text)
+                Assert.AreEqual("Kitchen sockets|Kitchen sockets", feeder.Code & "|" & pnl.MyTree.SelectedNode.Text)
             End Using
         End Sub
 

@@ -115,11 +115,11 @@ Partial Public Class pnlLibCircuits
 
 			Case e.Node.Tag.GetType Is GetType(Feeder)
 				Dim Panel = DirectCast(e.Node.Tag, Feeder)
-				If Panel.Name = e.Label Then
+				If Panel.Code = e.Label Then
 					Exit Sub
 				End If
 
-				undoChanges.Add(New UndoableChange(Panel, "Name", e.Label, Panel.Name, Nothing, ""))
+				undoChanges.Add(New UndoableChange(Panel, "Code", e.Label, Panel.Code, Nothing, ""))
 
 			' Other node types cannot be renamed; cancelling the edit restores the old label.
 			Case Else

@@ -110,7 +110,7 @@ Namespace Libraries.UI
                         Dim cNode = vNode.Nodes.Add(fc.Name)
                         cNode.Tag = fc
                         For Each f In fc.Feeders
-                            Dim fNode = cNode.Nodes.Add(f.Name)
+                            Dim fNode = cNode.Nodes.Add(f.Code)
                             fNode.Tag = f
                         Next
                     Next
@@ -150,7 +150,7 @@ Namespace Libraries.UI
         Private Sub RemoveFeeder()
             Dim f = ActiveFeeder
             If f Is Nothing OrElse Not CanChangeSelection OrElse f.Category Is Nothing Then Return
-            If MessageBox.Show(String.Format("{0} {1}?", SimpleLocalization.L("Delete", "Διαγραφή"), f.Name), Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
+            If MessageBox.Show(String.Format("{0} {1}?", SimpleLocalization.L("Delete", "Διαγραφή"), f.Code), Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
             Dim cat = f.Category
             Dim cmd As New Command(UndoableChange.RemoveFromList(f, cat.Feeders, Nothing, "", -1), _Controls.GetString("%%DeleteFeeder%%"), AddressOf LoadTreeAndSelect, cat)
             cmd.Execute(False)
