@@ -62,6 +62,48 @@ Imports VelmeMex.Localization
     End Sub
 
     ''' <summary>
+    ''' The title bar's Undo names the last command in words with its values: a room drawn, then
+    ''' moved, then renamed in its grid.
+    ''' </summary>
+    <TestMethod()> Public Sub UndoTooltip_NamesTheLastCommandInWords()
+        Abbreviations.TestInitialize()
+        Architectural.Tests.Abbreviations.ClickRoomTool()
+        Click(New Geometry.Point(0, 0, 0, -1, -1), New Geometry.Point(4, 0, 0, -1, -1), New Geometry.Point(4, 3, 0, -1, -1), New Geometry.Point(0, 3, 0, -1, -1), New Geometry.Point(0, 0, 0, -1, -1))
+        Dim captions As New List(Of String) From {frm.Toolset.GetTool("Undo").Tooltip}
+        Architectural.Tests.Abbreviations.ClickArrowTool()
+        Architectural.Tests.Abbreviations.ClickAndDrag(2, 1.5, 3, 1.5)
+        captions.Add(frm.Toolset.GetTool("Undo").Tooltip)
+        Architectural.Tests.Abbreviations.SetPropertyGridValue("ArchRoom.Name", "Kitchen")
+        captions.Add(frm.Toolset.GetTool("Undo").Tooltip)
+        Assert.AreEqual("Undo (Add room Room 1)|Undo (Move elements)|Undo (Change of ArchRoom.Name from Room 1 to Kitchen in table Room)", String.Join("|", captions))
+    End Sub
+
+    ''' <summary>
+    ''' A window drawn with the window tool, and a door drawn with the door tool, head the rows of
+    ''' their grids with categories in words (General, Dimensions, ...), not by their Cat_ keys.
+    ''' </summary>
+    <TestMethod()> Public Sub WindowAndDoorGrids_HeadTheirCategories()
+        Abbreviations.TestInitialize()
+        Architectural.Tests.Abbreviations.ClickWallTool()
+        Click(New Geometry.Point(0, 0, 0, -1, -1), New Geometry.Point(10, 0, 0, -1, -1))
+        Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+        Architectural.Tests.Abbreviations.ClickWindowTool()
+        Click(3, -0.1)
+        Architectural.Tests.Abbreviations.ClickDoorTool()
+        Click(7, -0.1)
+        Click(7, 1)
+        Dim unnamed As New List(Of String)
+        For Each opening In Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Architectural.Elements.Opening)
+            Dim tool As Architectural.Tools.ITool = If(TypeOf opening Is Architectural.Elements.Window, Architectural.Tests.Abbreviations.ClickWindowTool(), CType(Architectural.Tests.Abbreviations.ClickDoorTool(), Architectural.Tools.ITool))
+            Dim pg As New WindowsForms.XPropertyGrid("English")
+            tool.InitializePropertyGrid(pg, New List(Of Architectural.Elements.Element) From {opening})
+            pg.Source = opening
+            unnamed.AddRange(UnnamedRows(pg.Properties, opening).Where(Function(r) r.Contains(":")).Prepend(opening.GetType.Name))
+        Next
+        Assert.AreEqual("Window, Door", String.Join(", ", unnamed))
+    End Sub
+
+    ''' <summary>
     ''' The heating grids (a room, a pipe, a pipe fitting, the radiator, DHW cylinder, boiler, heat
     ''' pump, buffer tank, supply and return air diffusers, heat recovery ventilator, heating boiler,
     ''' the DX air conditioners, an underfloor circuit and a dry underfloor slab placed, the riser

@@ -45,6 +45,9 @@ Public Class NumericTool
         num.Value = Math.Min(Math.Max(Value, Min), Max)
         num.Width = If(Width > 0, Width, 60)
         num.TextAlign = HorizontalAlignment.Right
+        ' Mono docks the field's text box before its spin buttons, so the text ran on under them;
+        ' brought to the front, it is docked last and fills only what the buttons leave.
+        num.Controls.OfType(Of System.Windows.Forms.TextBox).Single.BringToFront()
 
         Me.Width = lbl.Width + num.Width
         Me.Height = num.Height
