@@ -107,6 +107,61 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlLibProducts_FavoriteOfShippedFamily_SavedInUserLibrary()
+        ' Each category shows the user's library beside the shipped one; a shipped family added to the favourites shows in
+        ' the favourites grid and is written to the user's library file.
+        Dim userLib As ProductsLibrary = Manager.Instance.GetCachedLibrary(Categories.Radiators, VelmeMex.Libraries.LibraryType.User)
+        Try
+            Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "")
+                Assert.AreEqual(2, pnl.MyTree.Nodes(0).Nodes.Count)
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+                Dim table = CType(pnl.MyTree.SelectedNode.Tag, ModelTable)
+                pnl.Action("AddToFavorites")
+                Assert.AreEqual(1, CType(pnl.Controls.Find("DBGridFavorites", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid).Rows.Count)
+                pnl.Action("Save")
+                Dim saved = Manager.Instance.OpenLibraryInstance(Categories.Radiators, VelmeMex.Libraries.LibraryType.User, New VelmeMex.Units, userLib.Filename)
+                Assert.AreEqual(table.guid.ToString, saved.Favorites.Single.ReferenceGuid)
+            End Using
+        Finally
+            userLib.Favorites.Clear()
+            userLib.Save()
+        End Try
+    End Sub
+
+    <TestMethod()>
+    Public Sub pnlLibProducts_RenameInUserLibrary_Undoable()
+        ' A label edit renames a manufacturer of the user's library as one undoable change and gives Delete its shortcut
+        ' back; an empty name is refused and the shipped library's families keep their names.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "")
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            Dim endEdit = Sub(node As TreeNode, label As String) GetType(TreeView).GetMethod("OnAfterLabelEdit", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(pnl.MyTree.Tree, {New NodeLabelEditEventArgs(node, label)})
+            Dim shipped = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            Dim shippedName = shipped.Text
+            pnl.MyTree.SelectedNode = pnl.MyTree.Nodes(0).Nodes("L:" & CInt(VelmeMex.Libraries.LibraryType.User))
+            pnl.Action("cmnuNewManufacturer")
+            Dim m = CType(pnl.MyTree.SelectedNode.Tag, VelmeMex.Libraries.Manufacturer)
+            Dim oldName = m.Name
+            Try
+                endEdit(pnl.MyTree.SelectedNode, " ")
+                Assert.AreEqual(oldName, m.Name)
+                pnl.Action("Rename")
+                endEdit(pnl.MyTree.SelectedNode, "Acme")
+                Assert.AreEqual("Acme", m.Name)
+                Assert.AreEqual(Keys.Delete, CType(pnl.MyTree.ContextMenuStrip.Items("cmnuDelete"), ToolStripMenuItem).ShortcutKeys)
+                cmds.Last.Unexecute()
+                Assert.AreEqual(oldName, m.Name)
+                endEdit(shipped, "Renamed")
+                Assert.AreEqual(shippedName, CType(shipped.Tag, ModelTable).Name)
+            Finally
+                For Each c In Enumerable.Reverse(cmds)
+                    If c.Executed Then c.Unexecute()
+                Next
+            End Try
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

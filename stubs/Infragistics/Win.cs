@@ -292,7 +292,7 @@ namespace Infragistics.Win
             foreach (var c in ChildElements) { if (type.IsInstanceOfType(c) && Equals(c.Context, context)) return c; var d = c.GetDescendant(type, context); if (d != null) return d; }
             return null;
         }
-        public UIElement ElementFromPoint(Point point)
+        public virtual UIElement ElementFromPoint(Point point)
         {
             foreach (var c in ChildElements) if (c.Rect.Contains(point)) return c.ElementFromPoint(point) ?? c;
             return Rect.Contains(point) ? this : null;

@@ -28,7 +28,8 @@ Namespace UI
 
         ''' <summary>
         ''' With no node, rebuilds the whole tree: one node per visible category and below it the
-        ''' category's product library. With a node, rebuilds that node's children.
+        ''' category's product library and the user's library. With a node, rebuilds that node's
+        ''' children.
         ''' </summary>
         Private Sub LoadMyTree(Optional ByVal node As Object = Nothing)
             Dim n As TreeNode = TryCast(node, TreeNode)
@@ -75,6 +76,13 @@ Namespace UI
                         lNode.Tag = [lib]
                         FillNode(lNode)
                     End If
+                    ' Beside it the user's own library of the category, which keeps the favourites
+                    ' and the user's tables (made empty in the user's folder on first use).
+                    Dim userLib As ProductsLibrary = Manager.Instance.GetCachedLibrary(c, LibraryType.UserLib, _units)
+                    If [lib] IsNot Nothing Then userLib.ResolveFavorites([lib])
+                    Dim uNode As TreeNode = node.Nodes.Add("L:" & CInt(userLib.Type), L("MyTree_User"))
+                    uNode.Tag = userLib
+                    FillNode(uNode)
 
                 Case TypeOf node.Tag Is ProductsLibrary
                     Dim [lib] As ProductsLibrary = CType(node.Tag, ProductsLibrary)
@@ -158,6 +166,9 @@ Namespace UI
             Dim node As TreeNode = e.Node
             _currentTables.Clear()
             _currentTables.AddRange(GetNodeTables(node))
+            ' The favourites shown are those of the selected category, kept in its user library.
+            Dim userLib As ProductsLibrary = If(node Is Nothing OrElse node.Tag Is Nothing, Nothing, GetLibrary(GetNodeCategory(node), LibraryType.UserLib))
+            If userLib IsNot Nothing AndAlso _xFavorites.Datasource IsNot userLib.Favorites Then _xFavorites.Datasource = userLib.Favorites
             If node IsNot Nothing AndAlso TypeOf node.Tag Is ModelTable Then
                 _currentTable = CType(node.Tag, ModelTable)
             Else
@@ -169,13 +180,36 @@ Namespace UI
         End Sub
 
         ''' <summary>
-        ''' Saves the library of the selected node, if the user may change it.
+        ''' Ends a rename begun by Action("rename"): a manufacturer, category or table of a library
+        ''' the user may change takes the new name as one undoable change; an empty name, a
+        ''' cancelled edit or any other node keeps the old one. The Delete shortcut comes back
+        ''' either way.
+        ''' </summary>
+        Private Sub MyTree_AfterLabelEdit(ByVal sender As Object, ByVal e As NodeLabelEditEventArgs) Handles MyTree.AfterLabelEdit
+            MyTree.LabelEdit = False
+            cmnuDelete.ShortcutKeys = Keys.Delete
+            If e.Label Is Nothing Then Exit Sub
+            Dim newName As String = e.Label.Trim
+            If newName = "" OrElse NodeLocked(e.Node) OrElse Not (TypeOf e.Node.Tag Is Manufacturer OrElse TypeOf e.Node.Tag Is Category OrElse TypeOf e.Node.Tag Is ModelTable) Then
+                e.CancelEdit = True
+                Exit Sub
+            End If
+            Dim oldName As String = CStr(CallByName(e.Node.Tag, "Name", CallType.Get))
+            Dim cmd As New Command(New UndoableChange(e.Node.Tag, "Name", newName, oldName, Nothing, ""), "", AddressOf LoadMyTreeByTag, e.Node.Tag)
+            cmd.Execute(False)
+            RaiseEvent DataChanged(cmd, Me)
+        End Sub
+
+        ''' <summary>
+        ''' Saves every library of the tree that the user may change: the user's libraries, which
+        ''' also keep the favourites of the shipped ones.
         ''' </summary>
         Friend Sub SaveChanges()
-            Dim [lib] As ProductsLibrary = GetNodeLibrary(MyTree.SelectedNode)
-            If [lib] Is Nothing Then Exit Sub
-            If NodeLocked(MyTree.SelectedNode) Then Exit Sub
-            [lib].Save()
+            For Each cNode As TreeNode In MyTree.Nodes
+                For Each lNode As TreeNode In cNode.Nodes
+                    If TypeOf lNode.Tag Is ProductsLibrary AndAlso Not NodeLocked(lNode) Then CType(lNode.Tag, ProductsLibrary).Save()
+                Next
+            Next
         End Sub
 
         ''' <summary>
