@@ -428,6 +428,18 @@ Namespace Tests
             Assert.AreEqual("630 kVA", item.NominalValue)
         End Sub
 
+        ''' <summary>A new MV board's feeder to its default transformer (630 kVA) takes the library's 40 A fuse, the transformer's fuse link, so Calculate project finds its rating.</summary>
+        <TestMethod()> Public Sub DefaultTransformerFeederTakesItsFuseLink()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(project.PPCNode, dist.MyTree.Nodes)
+            dist.Action("addpinakashv")
+            Dim trafo = project.PPCNode.GetTransformersRecursive.Last
+            Dim feeder = CType(trafo.ParentNode, Pinakas).MainBusbar.GetBusBarElementsRecursive.OfType(Of Circuit).Single(Function(c) c.Load.SubNode Is trafo)
+            Assert.AreEqual(40.0, feeder.OvercurrentMaterial.LibMaterialDetails?.RatedValue)
+        End Sub
+
         ''' <summary>A shipped sample, calculated once, sizes every switchgear device of its bill of quantities (none reads "...").</summary>
         <TestMethod()> Public Sub SampleProjectsCalculatedOnceSizeTheirSwitchgear()
             For Each name In {"Office building", "Apartment block", "Shooting Academy", "Music school", "Net metering storage", "RitePrice Supermarket"}
