@@ -48,6 +48,20 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>A shipped sample opens with its devices' tripping results: the tripping-curve form of Office building's DB1 circuit 2 (sockets) reads its let-through energy and disconnection time within their limits.</summary>
+        <TestMethod()> Public Sub SampleOpensWithItsTrippingResults()
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+            IO.File.Copy(Global.VelmeMex.Applications.Application.Current.Folders.StartupPath("sample_projects", "Office building.elecproj"), file)
+            Dim result As VelmeMex.Projects.Project.OpenProjectResult
+            Dim opened = CType(VelmeMex.Tests.TestBed.Current.OpenProject(file, result), ElectricalProject)
+            opened.Unlock()
+            IO.File.Delete(file)
+            Dim circuit = opened.PPCNode.GetSubPinakesRecursive()(0).AllCircuits.Single(Function(c) c.SingleLineNo = 2)
+            Using frm As New UI.frmTrippingCurve(circuit, circuit.OvercurrentMaterial, opened.ElectricalSettings, circuit.Cable.Ia)
+                Assert.AreEqual("", String.Join(", ", {frm.LabelSymbol_Condition3.Text, frm.LabelSymbol_condition5.Text}.Where(Function(t) t.Contains("Failed") OrElse t = "Not intersection")))
+            End Using
+        End Sub
+
         ''' <summary>
         ''' The absorbed power of a load group follows its circuits as soon as it is read: 2 kW at
         ''' cosφ 0.8 give 2 kW and 2.5 kVA. The generator totals only the essential loads it lists.
