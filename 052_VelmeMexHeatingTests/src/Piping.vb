@@ -944,4 +944,25 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreEqual(VelmeMex.Piping.Elements.PipeRoute.RouteTypes.LoopCircuit, route.RouteType)
         Assert.AreEqual("MNF1, RAD1, SP1, SP2", Architectural.Tests.Abbreviations.bld.TakeSnapshot.ElementNames)
     End Sub
+
+    <TestMethod()>
+    Public Sub LoopPipe_ThroughTwoRadiators_CarriesBothLoads_AndFeedsTheSecondWithTheFirstsReturn()
+        TestInitialize()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Dim radiator1 = Abbreviations.AddRadiator(3, 0)
+        Dim radiator2 = Abbreviations.AddRadiator(6, 0)
+        Abbreviations.ClickSinglePipeTool()
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsSupplyPoint)
+        Architectural.Tests.Abbreviations.Click(1.5, 1)
+        Architectural.Tests.Abbreviations.Click(radiator1.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).Single.RefSupplyPoint)
+        Architectural.Tests.Abbreviations.Click(radiator2.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).Single.RefSupplyPoint)
+        Architectural.Tests.Abbreviations.Click(1.5, -1)
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsReturnPoint)
+        ' The one route sizes both radiators in series: it carries both loads, and the second
+        ' radiator takes the water the first gives back.
+        Dim route = CType(Abbreviations.prjh.PipeRoutes.Single, VelmeMex.Heating.Elements.PipeRoute)
+        Assert.AreEqual("RAD1, RAD2", String.Join(", ", route.HeatEmitters.Select(Function(h) h.Name)))
+        Assert.AreEqual(radiator1.Qmin + radiator2.Qmin, route.Q, 0.01)
+        Assert.AreEqual(radiator1.thita_R, radiator2.thita_V, 0.001)
+    End Sub
 End Class

@@ -573,12 +573,13 @@ Namespace Elements
 
         ''' <summary>
         ''' The route that feeds the emitter: the first water route that ends at it (a ducted fan
-        ''' coil unit's return air duct ends at it too). Each read scans the project's routes again.
+        ''' coil unit's return air duct ends at it too), or the loop one of whose pipes ends at it.
+        ''' Each read scans the project's routes again.
         ''' </summary>
         Public ReadOnly Property PipeRoute As PipeRoute
             Get
                 If Project Is Nothing Then Return Nothing
-                Return (From pr In Project.PipeRoutes Where pr.ToElement Is Me AndAlso pr.RouteType <> Piping.Elements.PipeRoute.RouteTypes.FlexibleAirDuct).FirstOrDefault
+                Return (From pr In Project.PipeRoutes Where (pr.ToElement Is Me OrElse pr.RouteType = Piping.Elements.PipeRoute.RouteTypes.LoopCircuit AndAlso pr.GetPipes.Any(Function(p) p.ToElement Is Me)) AndAlso pr.RouteType <> Piping.Elements.PipeRoute.RouteTypes.FlexibleAirDuct).FirstOrDefault
             End Get
         End Property
 
@@ -714,12 +715,13 @@ Namespace Elements
         End Function
 
         ''' <summary>
-        ''' The supply pipe of the emitter's route that ends here; at most one.
+        ''' The pipe of the emitter's route that ends here (its supply pipe, or on a loop the pipe
+        ''' from the element before); at most one.
         ''' </summary>
         Public Overridable Function GetIncomingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableWithAccessories.GetIncomingPipes
             Dim cnpis As New ExtendedList(Of ConnectionPipe)
             If PipeRoute IsNot Nothing Then
-                For Each cnpi In PipeRoute.GetPipes(PipeRunningFluid.Supply)
+                For Each cnpi In PipeRoute.GetPipes()
                     If cnpi.ToElement Is Me Then cnpis.Add(cnpi) : Exit For
                 Next
             End If
@@ -727,12 +729,13 @@ Namespace Elements
         End Function
 
         ''' <summary>
-        ''' The return pipe of the emitter's route that starts here; at most one.
+        ''' The pipe of the emitter's route that starts here (its return pipe, or on a loop the pipe
+        ''' to the element after); at most one.
         ''' </summary>
         Public Overridable Function GetOutgoingPipes() As IEnumerable(Of Piping.Elements.ConnectionPipe) Implements IPipeConnectableWithAccessories.GetOutgoingPipes
             Dim cnpis As New ExtendedList(Of ConnectionPipe)
             If PipeRoute IsNot Nothing Then
-                For Each cnpi In PipeRoute.GetPipes(PipeRunningFluid.Return)
+                For Each cnpi In PipeRoute.GetPipes()
                     If cnpi.FromElement Is Me Then cnpis.Add(cnpi) : Exit For
                 Next
             End If
@@ -757,6 +760,7 @@ Namespace Elements
 
         Public Function GetHydronicNodeType(Optional fluid As PipeRunningFluid = PipeRunningFluid.Undefined) As HydronicNodeTypes _
             Implements IPipeConnectableWithAccessories.GetHydronicNodeType
+            If PipeRoute?.RouteType = Piping.Elements.PipeRoute.RouteTypes.LoopCircuit Then Return HydronicNodeTypes.LoopEmitter
             Return HydronicNodeTypes.Normal
         End Function
 

@@ -1295,13 +1295,15 @@ Namespace Elements
       ' Kinds the heating program adds; appended so the stored numbers above keep their meaning.
       Direct               'A route that runs straight from one element to the next
       HeatEmitters         'A route feeding heat emitters
-      HeatingWarmWater     'Warm water of a heating circuit
       CoolingWarmWater     'Warm (return) water of a cooling circuit
       CoolingColdWater     'Chilled water of a cooling circuit
       LoopReversedReturn   'A loop whose return runs back the other way (Tichelmann)
-      One_Pipe_Circuit     'A one-pipe circuit with the emitters in series
       Primary              'The primary circuit of the heat generators
       Radial               'A radial circuit from a manifold
+      ' The heating calculation and reports name the loop tool's one-pipe circuit so; in this
+      ' order, a loop's route type reads One_Pipe_Circuit (ToString).
+      One_Pipe_Circuit = LoopCircuit
+      HeatingWarmWater = LoopCircuit
     End Enum
 
     ''' <summary>
