@@ -55,4 +55,30 @@ Imports VelmeMex.Tests
 
     End Sub
 
+    ''' <summary>
+    ''' Libraries -> Weather files, under User: a new region and country renamed and a new city that
+    ''' opens with its grids; the city deleted and saved, the user library keeps the new names alone.
+    ''' </summary>
+    <TestMethod()> Public Sub WeatherFiles_UserRegionCountryCity_RenamedDeletedAndSaved()
+        File.Delete(New Global.VelmeMex.WeatherFiles.Libraries.WeatherFiles(Global.VelmeMex.Libraries.LibraryType.User, New Units).Filename)
+        Using pnl As New Global.VelmeMex.WeatherFiles.UI.pnlLibWeatherFiles, f As New Form
+            f.Controls.Add(pnl) : f.Show()
+            Dim tree = pnl.MyTree.Controls.OfType(Of TreeView).Single
+            Dim rename = Sub(name As String)
+                             tree.Controls.OfType(Of TextBox).Single.Text = name
+                             tree.SelectedNode.EndEdit(False)
+                         End Sub
+            pnl.MyTree.SelectedNode = pnl.MyTree.Nodes(1)
+            pnl.Action("NewItem") : rename("Atlantis")
+            pnl.Action("NewItem") : rename("Utopia")
+            pnl.Action("NewItem")
+            pnl.Action("DeleteItem")
+            pnl.Action("Save")
+        End Using
+        Dim saved As New Global.VelmeMex.WeatherFiles.Libraries.WeatherFiles(Global.VelmeMex.Libraries.LibraryType.User, New Units)
+        Dim region = saved.Regions.Single(Function(r) r.Name_English = "Atlantis")
+        Assert.AreEqual("Utopia", saved.Countries(region).Single.NameEnglish)
+        Assert.AreEqual(0, saved.Countries(region).Single.Locations.Count)
+    End Sub
+
 End Class

@@ -608,12 +608,12 @@ Public Class pnlLibWeatherFiles
 #Region " Action "
 
     ''' <summary>
-    ''' Returns False while saving or with no selection. Otherwise it returns True for any command,
-    ''' known or not. Names are matched in lower case, so both ribbon keys and the context menu item
-    ''' names (passed from cmnuMenu_Click) work.
+    ''' Returns False while saving or with no selection (Save needs none). Otherwise it returns True
+    ''' for any command, known or not. Names are matched in lower case, so both ribbon keys and the
+    ''' context menu item names (passed from cmnuMenu_Click) work.
     ''' </summary>
     Function Action(ByVal cmd As String, Optional ByVal arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
-        If MyTree.SelectedNode Is Nothing Then Return False
+        If MyTree.SelectedNode Is Nothing AndAlso cmd.ToLowerInvariant <> "save" Then Return False
 
         If lChangeByCode Then Return False
 
@@ -1462,8 +1462,8 @@ Public Class pnlLibWeatherFiles
                 e.CancelEdit = True
             Else
 
-                ' The property written depends on the UI language: NameEnglish in English, Name
-                ' otherwise.
+                ' The property written depends on the UI language: NameEnglish in English (a
+                ' region's Name_English), Name otherwise.
                 Dim property_Name As String = SimpleLocalization.L("NameEnglish", "Name")
 
                 Dim OldName As String = Nothing
@@ -1473,6 +1473,7 @@ Public Class pnlLibWeatherFiles
                     Case TypeOf e.Node.Tag Is Models.Category
                         Dim theCategory As Models.Category = CType(e.Node.Tag, Models.Category)
                         OldName = SimpleLocalization.L(theCategory.Name_English, theCategory.Name)
+                        property_Name = SimpleLocalization.L("Name_English", "Name")
 
                     Case TypeOf e.Node.Tag Is Country
                         Dim theCountry As Country = CType(e.Node.Tag, Country)
