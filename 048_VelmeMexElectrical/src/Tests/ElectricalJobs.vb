@@ -465,6 +465,18 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>Libraries -> Cables and Characteristics show the shipped data's rows read-only (a rated voltage's U0 takes no edit, a group's devices open no editor).</summary>
+        <TestMethod()> Public Sub LibraryBrowsersRowsAreReadOnly()
+            Using cables As New Libraries.UI.pnlLibCables, characteristics As New Libraries.UI.pnlLibCharacteristics, f As New Form
+                f.Controls.Add(cables) : f.Controls.Add(characteristics) : f.Show()
+                For Each pnl As Libraries.UI.pnlLibraryBrowser In {cables, characteristics}
+                    pnl.MyTree.SelectedNode = pnl.MyTree.Nodes(0)
+                    Dim rows = ComponentModel.TypeDescriptor.GetProperties(pnl.Grid.SelectedObject).Cast(Of ComponentModel.PropertyDescriptor)
+                    Assert.AreEqual("", String.Join(", ", rows.Where(Function(p) Not p.IsReadOnly OrElse p.GetEditor(GetType(Drawing.Design.UITypeEditor)) IsNot Nothing).Select(Function(p) p.Name)), pnl.Name)
+                Next
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub InspectionProtocolOpensWithItsMeasurementForm()
             Dim panel = VelmeMex.Tests.TestBed.Current.mainForm.SetPanel(GetType(Installations.UI.pnlInspectionProtocol).Name).Result
             Assert.IsInstanceOfType(panel, GetType(Installations.UI.pnlInspectionProtocol))

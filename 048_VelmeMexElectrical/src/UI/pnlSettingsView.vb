@@ -93,21 +93,22 @@ Namespace UI
 
         ''' <summary>
         ''' The chosen public properties of an object as a property-grid source; values are read
-        ''' from and written to the object itself. A property without a setter is shown read-only.
+        ''' from and written to the object itself. A property without a setter, or every one when
+        ''' readOnly is given, is shown read-only.
         ''' </summary>
         Friend Class PropertySubset
             Implements ICustomTypeDescriptor
             Private ReadOnly _Target As Object
             Private ReadOnly _Properties As PropertyDescriptorCollection
 
-            Public Sub New(target As Object, names As String())
+            Public Sub New(target As Object, names As String(), Optional [readOnly] As Boolean = False)
                 _Target = target
                 Dim all = TypeDescriptor.GetProperties(target)
                 Dim strings = ObjectInfo(target)
                 Dim chosen As New List(Of PropertyDescriptor)
                 For Each n In names
                     Dim p = all.Find(n, True)
-                    If p IsNot Nothing Then chosen.Add(New TargetProperty(p, target, strings))
+                    If p IsNot Nothing Then chosen.Add(New TargetProperty(p, target, strings, [readOnly]))
                 Next
                 _Properties = New PropertyDescriptorCollection(chosen.ToArray, True)
             End Sub
@@ -181,12 +182,14 @@ Namespace UI
             Private ReadOnly _DisplayName As String
             Private ReadOnly _Description As String
             Private ReadOnly _Strings As Dictionary(Of String, String)
+            Private ReadOnly _ReadOnly As Boolean
 
-            Public Sub New(inner As PropertyDescriptor, target As Object, strings As Dictionary(Of String, String))
+            Public Sub New(inner As PropertyDescriptor, target As Object, strings As Dictionary(Of String, String), [readOnly] As Boolean)
                 MyBase.New(inner.Name, New Attribute() {})
                 _Inner = inner
                 _Target = target
                 _Strings = strings
+                _ReadOnly = [readOnly]
                 Dim key = {inner.Name, "Name_" & inner.Name}.FirstOrDefault(Function(k) strings.ContainsKey(k))
                 _DisplayName = If(key Is Nothing, inner.Name, strings(key))
                 _Description = If(strings.ContainsKey("Desc_" & inner.Name), strings("Desc_" & inner.Name), "")
@@ -208,7 +211,7 @@ Namespace UI
             End Property
             Public Overrides ReadOnly Property IsReadOnly As Boolean
                 Get
-                    Return _Inner.IsReadOnly
+                    Return _ReadOnly OrElse _Inner.IsReadOnly
                 End Get
             End Property
             Public Overrides ReadOnly Property PropertyType As Type
@@ -251,6 +254,10 @@ Namespace UI
                     Return MyBase.ConvertTo(context, culture, value, destinationType)
                 End Function
             End Class
+            ''' <summary>A read-only row opens no editor (Mono's grid would let a collection or image editor change it).</summary>
+            Public Overrides Function GetEditor(editorBaseType As Type) As Object
+                Return If(_ReadOnly, Nothing, MyBase.GetEditor(editorBaseType))
+            End Function
             Public Overrides Function CanResetValue(component As Object) As Boolean
                 Return False
             End Function

@@ -49,10 +49,13 @@ Namespace Libraries.UI
         End Sub
 
         Private Sub MyTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles MyTree.AfterSelect
-            ' An item with a strings file (langres\ObjectInfo) shows the properties the file names, by those names.
-            Dim strings = If(e.Node?.Tag Is Nothing, Nothing, Electrical.UI.pnlSettingsView.PropertySubset.ObjectInfo(e.Node.Tag))
-            If strings Is Nothing OrElse strings.Count = 0 Then Grid.SelectedObject = e.Node?.Tag : Return
-            Grid.SelectedObject = New Electrical.UI.pnlSettingsView.PropertySubset(e.Node.Tag, strings.Keys.Where(Function(k) k.StartsWith("Name_")).Select(Function(k) k.Substring(5)).ToArray)
+            ' An item with a strings file (langres\ObjectInfo) shows the properties the file names, by those names,
+            ' another its browsable properties; the library's data is read-only here.
+            If e.Node?.Tag Is Nothing Then Grid.SelectedObject = Nothing : Return
+            Dim strings = Electrical.UI.pnlSettingsView.PropertySubset.ObjectInfo(e.Node.Tag)
+            Dim names = If(strings Is Nothing OrElse strings.Count = 0, TypeDescriptor.GetProperties(e.Node.Tag).Cast(Of PropertyDescriptor).Where(Function(p) p.IsBrowsable).Select(Function(p) p.Name),
+                           strings.Keys.Where(Function(k) k.StartsWith("Name_")).Select(Function(k) k.Substring(5)))
+            Grid.SelectedObject = New Electrical.UI.pnlSettingsView.PropertySubset(e.Node.Tag, names.ToArray, True)
         End Sub
 
         Public ReadOnly Property ResxFiles As List(Of String) Implements VelmeMex.WindowsForms.ILocalizable.ResxFiles
