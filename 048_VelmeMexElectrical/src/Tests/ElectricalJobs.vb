@@ -284,6 +284,41 @@ Namespace Tests
             Assert.AreEqual(7.0, CType(row.ListObject, UI.CircuitRow).Circuit.Load.kW)
         End Sub
 
+        <TestMethod(), Timeout(60000)> Public Sub CircuitsViewShowsTheSynchronisedLoadAtOnce()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim rows = grid.Rows(0).ChildBands(0).Rows
+            Dim first = CType(rows(0).ListObject, UI.CircuitRow).Circuit
+            Dim second = CType(rows(1).ListObject, UI.CircuitRow).Circuit
+            ' A 6 kW socket on the plan names the first circuit; the second circuit is the active one.
+            Dim socket As New eSymbol(New VelmeMex.Geometry.Point(1, 1, 0), "") With {.Pinakas = board, .Circuit = first, .Power = 6000}
+            Dim building = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject).Building
+            building.Elements.Add(socket)
+            circuits.SelectBusBarElement(second, New List(Of BusbarElement) From {second})
+            ' Synchronize, answered with OK and the differing circuit ticked.
+            Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of UI.frmSyncronizePanel).FirstOrDefault
+                                       If frm Is Nothing OrElse Not frm.Visible Then Return
+                                       timer.Stop()
+                                       frm.OK_Button.PerformClick()
+                                   End Sub
+            timer.Start()
+            circuits.Action("syncronizecircuits")
+            building.Elements.Remove(socket)
+            Dim view As DataGridView = grid
+            Dim cells = view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is rows(0)).Cells
+            Assert.AreEqual(6.0, CDbl(cells("Circuit.Load.kw").Value), 0.0001)
+            ' Its cable is sized for the new load.
+            Assert.IsTrue(CDbl(cells("Circuit.Cable.Iz").Value) >= CDbl(cells("Circuit.Cable.Ib").Value), $"Iz {cells("Circuit.Cable.Iz").Value} < Ib {cells("Circuit.Cable.Ib").Value}")
+        End Sub
+
         <TestMethod()> Public Sub LOMViewHeadsItsColumns()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

@@ -96,7 +96,8 @@ Namespace UI
 
         ''' <summary>
         ''' Redraws the rows of the elements the command touched (the active and selected ones
-        ''' before and after it), so their cells show the recalculated values.
+        ''' before and after it, and the circuits whose values or loads it changed), so their cells
+        ''' show the recalculated values.
         ''' </summary>
         Private Sub UpdateActiveAndSelectedCircuitRows(cmd As Command)
             Dim touched As New List(Of BusbarElement)(ActiveAndSelectedBusBarElement)
@@ -105,6 +106,7 @@ Namespace UI
                 If ec.ActiveBusbarElementAfterExecution IsNot Nothing Then touched.Add(ec.ActiveBusbarElementAfterExecution)
                 If ec.SelectedBusBarElementAfterExecution IsNot Nothing Then touched.AddRange(ec.SelectedBusBarElementAfterExecution)
             End If
+            If cmd IsNot Nothing Then touched.AddRange(cmd.Changes.Select(Function(ch) If(TryCast(ch.DataObject, Elements.Load)?.Circuit, ch.DataObject)).OfType(Of BusbarElement))
             _ChangeByCode = True
             For Each row As UltraGridRow In AllCircuitRows
                 If touched.Contains(RowElement(row)) Then row.Refresh(RefreshRow.FireInitializeRow)
@@ -283,15 +285,16 @@ Namespace UI
 #Region " Undo / Redo "
 
         ''' <summary>
-        ''' After a command, its undo or its redo: recalculates the board and reloads the rows
-        ''' when the command asks for it, then selects the elements that were active before (undo)
-        ''' or after it (do, redo).
+        ''' After a command, its undo or its redo: recalculates the board (its circuits' cables,
+        ''' then its totals) and reloads the rows when the command asks for it, then selects the
+        ''' elements that were active before (undo) or after it (do, redo).
         ''' </summary>
         Private Sub HandleUndoRedo(cmd As String, arg As Object)
             If ActivePinakas Is Nothing Then Return
             Dim ec = TryCast(arg, ElementCommand)
 
             If ec IsNot Nothing AndAlso ec.RecalculatePinakas Then
+                ActivePinakas.CalculateCircuits(True)
                 ActivePinakas.CalculatekWAndIncomerCable(True)
                 ActivePinakas.CalculateLowVoltagePinakesDUTotal()
             End If
