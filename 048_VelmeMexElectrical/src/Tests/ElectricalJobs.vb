@@ -340,6 +340,23 @@ Namespace Tests
             Assert.AreSame(grid.Rows(0), grid.ActiveRow)
         End Sub
 
+        <TestMethod()> Public Sub ProjectFamiliesModelsGridKeepsItsSavedHeight()
+            ' The program saves every splitter's distance and restores it when the panel is shown.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, VelmeMex.Products.IProjectWithProducts)
+            Dim model = project.GetProductTables(VelmeMex.Products.Categories.Luminaires).SelectMany(Function(t) t.Models).First()
+            Using frm As New Form With {.Name = "frmFamilies", .ClientSize = New Size(1000, 800)}
+                Dim products As New VelmeMex.Products.UI.pnlProjectProducts(New TreeView, project) With {.Dock = DockStyle.Fill}
+                frm.Controls.Add(products)
+                frm.Show()
+                products.CurrentModel = model
+                Dim split = products.Controls.OfType(Of SplitContainer).Single
+                Dim gridHeight = split.SplitterDistance
+                Applications.WindowsForms.ControlsSettings.SaveSettings(frm)
+                Applications.WindowsForms.ControlsSettings.LoadSettings(frm)
+                Assert.AreEqual(gridHeight, split.SplitterDistance)
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub IncomerViewOpens()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

@@ -17,9 +17,10 @@ Namespace UI
         Inherits UserControl
         Implements IDataChanger, IRaisesGenericEvent, IReceivesActions, IHasToolSet, IHasHelp, ILocalizable, IProductsContainer
 
-        Friend WithEvents splitTableData As New SplitContainer
-        Friend WithEvents splitDrawings As New SplitContainer
-        Friend WithEvents splitter3D As New SplitContainer
+        ' Named, as the saved splitter distances (ControlsSettings) are kept under the names of their path.
+        Friend WithEvents splitTableData As New SplitContainer With {.Name = "splitTableData"}
+        Friend WithEvents splitDrawings As New SplitContainer With {.Name = "splitDrawings"}
+        Friend WithEvents splitter3D As New SplitContainer With {.Name = "splitter3D"}
         Friend WithEvents picDimensions As New PictureBox
         Friend WithEvents picImage As New PictureBox
         Private WithEvents _tree As System.Windows.Forms.TreeView
