@@ -284,6 +284,41 @@ Namespace Tests
             Assert.AreEqual(7.0, CType(row.ListObject, UI.CircuitRow).Circuit.Load.kW)
         End Sub
 
+        <TestMethod(), Timeout(60000)> Public Sub CircuitsViewShowsTheSynchronisedLoadAtOnce()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim rows = grid.Rows(0).ChildBands(0).Rows
+            Dim first = CType(rows(0).ListObject, UI.CircuitRow).Circuit
+            Dim second = CType(rows(1).ListObject, UI.CircuitRow).Circuit
+            ' A 6 kW socket on the plan names the first circuit; the second circuit is the active one.
+            Dim socket As New eSymbol(New VelmeMex.Geometry.Point(1, 1, 0), "") With {.Pinakas = board, .Circuit = first, .Power = 6000}
+            Dim building = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject).Building
+            building.Elements.Add(socket)
+            circuits.SelectBusBarElement(second, New List(Of BusbarElement) From {second})
+            ' Synchronize, answered with OK and the differing circuit ticked.
+            Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of UI.frmSyncronizePanel).FirstOrDefault
+                                       If frm Is Nothing OrElse Not frm.Visible Then Return
+                                       timer.Stop()
+                                       frm.OK_Button.PerformClick()
+                                   End Sub
+            timer.Start()
+            circuits.Action("syncronizecircuits")
+            building.Elements.Remove(socket)
+            Dim view As DataGridView = grid
+            Dim cells = view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is rows(0)).Cells
+            Assert.AreEqual(6.0, CDbl(cells("Circuit.Load.kw").Value), 0.0001)
+            ' Its cable is sized for the new load.
+            Assert.IsTrue(CDbl(cells("Circuit.Cable.Iz").Value) >= CDbl(cells("Circuit.Cable.Ib").Value), $"Iz {cells("Circuit.Cable.Iz").Value} < Ib {cells("Circuit.Cable.Ib").Value}")
+        End Sub
+
         <TestMethod()> Public Sub LOMViewHeadsItsColumns()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
@@ -303,6 +338,23 @@ Namespace Tests
             grid.ActiveRow = Nothing
             grid.ActiveCell = grid.Rows(0).Cells(0)
             Assert.AreSame(grid.Rows(0), grid.ActiveRow)
+        End Sub
+
+        <TestMethod()> Public Sub ProjectFamiliesModelsGridKeepsItsSavedHeight()
+            ' The program saves every splitter's distance and restores it when the panel is shown.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, VelmeMex.Products.IProjectWithProducts)
+            Dim model = project.GetProductTables(VelmeMex.Products.Categories.Luminaires).SelectMany(Function(t) t.Models).First()
+            Using frm As New Form With {.Name = "frmFamilies", .ClientSize = New Size(1000, 800)}
+                Dim products As New VelmeMex.Products.UI.pnlProjectProducts(New TreeView, project) With {.Dock = DockStyle.Fill}
+                frm.Controls.Add(products)
+                frm.Show()
+                products.CurrentModel = model
+                Dim split = products.Controls.OfType(Of SplitContainer).Single
+                Dim gridHeight = split.SplitterDistance
+                Applications.WindowsForms.ControlsSettings.SaveSettings(frm)
+                Applications.WindowsForms.ControlsSettings.LoadSettings(frm)
+                Assert.AreEqual(gridHeight, split.SplitterDistance)
+            End Using
         End Sub
 
         <TestMethod()> Public Sub IncomerViewOpens()
