@@ -422,6 +422,27 @@ Public Class CoolingLoadPanel
     End Sub
 
     <TestMethod>
+    Public Sub ZoneCoilLoad_SumOfItsRoomsCoilLoads()
+        ' The zone's coil load takes in its rooms' ventilation load: at an hour it is the sum of
+        ' its rooms' coil loads, and its 24-hour node shows the ventilation row.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickRoomTool()
+        ClickBoxPoints(20, 0, 10, 10)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim flat = prjh.Flats.Single
+        SelectTreeNode("CoolingLoadTree", $"{flat.guid}#HeatGainsAndCoolingLoads")
+        Dim rows = FocusedPanelTester.GetControls(Of Infragistics.Win.UltraWinGrid.UltraGrid).Single.Rows.Select(Function(r) CType(r.ListObject, HourlyComponentTableRow)).ToList
+        Dim roomsAt15 = Function(key As Component.Key) prjh.Rooms().Sum(Function(r) r.CoolingCalculationResults.Single(Function(c) c.Month = 7 AndAlso c.Key = key).HourlyValues.Array(14))
+        Dim coil = flat.CoolingCalculationResults.Single(Function(c) c.Month = 7 AndAlso c.Key = Component.Key.CL_TOTAL4_COIL).HourlyValues.Array(14)
+        Dim ventilation = rows.SingleOrDefault(Function(r) r.Month = 7 AndAlso r.Key = Component.Key.CL_VENTIL)
+        Assert.IsTrue(roomsAt15(Component.Key.CL_VENTIL) <> 0 AndAlso Math.Abs(coil - roomsAt15(Component.Key.CL_TOTAL4_COIL)) < 0.001 AndAlso ventilation?.H15 = roomsAt15(Component.Key.CL_VENTIL).ToString("N0"),
+                      $"coil {coil:N1}, rooms {roomsAt15(Component.Key.CL_TOTAL4_COIL):N1}, ventilation row {ventilation?.H15}, rooms {roomsAt15(Component.Key.CL_VENTIL):N0}")
+    End Sub
+
+    <TestMethod>
     Public Sub PsychrometricChartSettingsNode()
         ' The node shows the project's chart settings, which the zone psychrometry chart is drawn from.
         ClickRoomTool()

@@ -171,12 +171,12 @@ Namespace Cooling
 
     ''' <summary>
     ''' Builds a new array on each call: heat gains first, then the keys listed by
-    ''' GetTotal2().KeysToSum.
+    ''' GetTotal2().KeysToSum, then CL_VENTIL, which GetTotal4() sums into the coil load.
     ''' </summary>
     Public Shared Function FlatResultsTableKeys() As Component.Key()
 
       ' Concat keeps duplicates, so a key in both sequences appears twice.
-      Return HeatGainKeys.Concat(ComponentSummation.GetTotal2().KeysToSum).ToArray()
+      Return HeatGainKeys.Concat(ComponentSummation.GetTotal2().KeysToSum).Concat({Key.CL_VENTIL}).ToArray()
 
     End Function
 
