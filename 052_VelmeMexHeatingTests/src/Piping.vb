@@ -942,6 +942,8 @@ Imports VectorDraw.Professional.vdObjects
         Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsReturnPoint)
         Dim route = Abbreviations.prjh.PipeRoutes.Single
         Assert.AreEqual(VelmeMex.Piping.Elements.PipeRoute.RouteTypes.LoopCircuit, route.RouteType)
-        Assert.AreEqual("MNF1, RAD1, SP1, SP2", Architectural.Tests.Abbreviations.bld.TakeSnapshot.ElementNames)
+        ' The template's default system is copper, a rigid one: each leg is drawn in straight
+        ' pipes with a fitting at every joint, as the double pipe tool draws them.
+        Assert.AreEqual("MNF1, RAD1, F1, SP2, F2, SP3, F3, SP4, F4, SP5, SP6, F5, SP7, F6, SP8, F7, SP9, F8, SP10, F9, SP11, SP12", Architectural.Tests.Abbreviations.bld.TakeSnapshot.ElementNames)
     End Sub
 End Class

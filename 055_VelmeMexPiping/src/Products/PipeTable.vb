@@ -13,11 +13,12 @@ Namespace Products
 
 #Region "Declarations"
         ''' <summary>
-        ''' Stored as an integer, so existing values must not change.
+        ''' Stored as an integer in libraries and projects. Flexible is 0, as
+        ''' ConnectionPipe.PipeMaterials.Flexible, which PipeTool.PipeMaterial maps it to by number.
         ''' </summary>
         Enum TubeType
-            Rigid = 0
-            Flexible = 1
+            Flexible = 0
+            Rigid = 1
             Drainage = 2
             FlexibleAirDuct = 3
             ' The project's pipe collections (HeatingProject.PipesCollection, GetPipeTables) name
