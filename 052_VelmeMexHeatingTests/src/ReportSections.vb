@@ -32,6 +32,23 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         table.Verify()
     End Sub
 
+    ''' <summary>A one-pipe loop's water flow, in its row and in the totals, reads in the circuit flow unit of its heading: G = Q / (1.163 × σ) l/h.</summary>
+    <TestMethod()> Public Sub OnePipeCircuits_LoopsWaterFlowInTheCircuitFlowUnit()
+        Dim manifold = AddManifold(0, 0)
+        Dim radiator = AddRadiator(3, 0)
+        ClickSinglePipeTool()
+        VelmeMex.Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsSupplyPoint)
+        VelmeMex.Architectural.Tests.Abbreviations.Click(1.5, 1)
+        VelmeMex.Architectural.Tests.Abbreviations.Click(radiator.GetConnectionPoints(VelmeMex.Piping.Elements.ConnectionPoint.Status.Unconnected, VelmeMex.Piping.Elements.ConnectionPoint.Pairing.Paired).Single.RefSupplyPoint)
+        VelmeMex.Architectural.Tests.Abbreviations.Click(1.5, -1)
+        VelmeMex.Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsReturnPoint)
+        Dim route = prjh.PipeRoutes.Single
+        Dim report As New VelmeMex.Heating.Reports.OnePipeCircuits(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), prjh)
+        Dim texts = report.GetBody2Table(manifold).Cells.Select(Function(c) c.ToString).ToList
+        Dim g = (route.Q / (1.163 * route.Sigma)).ToString("N1")
+        Assert.AreEqual(2, texts.Where(Function(t) t = g).Count, $"G {g} l/h in: {String.Join(" | ", texts)}")
+    End Sub
+
     ''' <summary>A project that never set the buffer-tank break lists its branches without it.</summary>
     <TestMethod()> Public Sub BranchesSourceToEmitter_NoBreakOnBufferTanksUnlessSet()
         Dim report As New VelmeMex.Heating.Reports.ListOfBranchesSourceToEmitter(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), prjh)

@@ -174,7 +174,7 @@ Namespace Reports
                     .AddCell(pr.Q.ToString("N0"))                                         '   Έντυπο παράθεσης Heat_Load
                     .AddCell(VelmeMex.Reports.Util.Val(pr, "Length", False))                                            '   Έντυπο παράθεσης Length
                     .AddCell(VelmeMex.Reports.Util.Val(pr, "Sigma", False))
-                    .AddCell(pr.G.ToString("N1"))                                         '   Έντυπο παράθεσης Gc
+                    .AddCell(pr.G_loop.ToString("N1"))                                    '   Έντυπο παράθεσης Gc
                     .AddCell(VelmeMex.Reports.Util.Val(pr, "V", False))                                                 '   Έντυπο παράθεσης V
 
                     .AddCell(VelmeMex.Reports.Util.Val(pr, "Valve_Turns_Balanced", False))                                            '   Έντυπο παράθεσης n για Z1
@@ -190,7 +190,7 @@ Namespace Reports
                     ' totals row is written.
                     totQ += pr.Q
                     totL += pr.Length
-                    totGc += pr.G
+                    totGc += pr.G_loop
                 Next
 
                 '   Γραμμή ΣΥΝΟΛΑ
