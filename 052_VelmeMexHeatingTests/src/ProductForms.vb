@@ -129,6 +129,29 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlLibProducts_ViewFavorites_OpensAtItsSplitterDistanceWithHeadings()
+        ' View favorites opens the favourites grid at the splitter distance it was given while hidden, its columns headed.
+        Dim userLib As ProductsLibrary = Manager.Instance.GetCachedLibrary(Categories.Radiators, VelmeMex.Libraries.LibraryType.User)
+        Try
+            Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "") With {.Dock = DockStyle.Fill}, f As New Form With {.ClientSize = New Size(1200, 800)}
+                f.Controls.Add(pnl) : f.Show()
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+                pnl.Action("AddToFavorites")
+                Dim split = CType(pnl.Controls.Find("splitMain", True)(0), SplitContainer)
+                Dim distance = split.SplitterDistance
+                pnl.FavoritesVisible = True
+                Assert.AreEqual(distance, split.SplitterDistance)
+                Assert.AreEqual(split.Width - split.SplitterWidth - distance, split.Panel2.Width)
+                Dim grid = CType(pnl.Controls.Find("DBGridFavorites", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                Assert.AreEqual("Name", grid.DisplayLayout.Bands(0).Columns("Reference.Name").Header.Caption)
+            End Using
+        Finally
+            userLib.Favorites.Clear()
+            userLib.Save()
+        End Try
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlLibProducts_RenameInUserLibrary_Undoable()
         ' A label edit renames a manufacturer of the user's library as one undoable change and gives Delete its shortcut
         ' back; an empty name is refused and the shipped library's families keep their names.

@@ -554,6 +554,19 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>Libraries -> Circuits: View favorites opens the favourites grid at the splitter distance it was given while hidden.</summary>
+        <TestMethod()> Public Sub CircuitsLibraryFavoritesOpenAtTheirSplitterDistance()
+            Using pnl As New Libraries.UI.pnlLibCircuits With {.Dock = DockStyle.Fill}, f As New Form With {.ClientSize = New Size(1200, 800)}
+                f.Controls.Add(pnl) : f.Show()
+                Dim split = pnl.SplitLibrariesFavorites
+                Dim distance = split.SplitterDistance
+                pnl.UpdateMyToolset("ViewFavorites", New VelmeMex.WindowsForms.Toolsets.StateButtonChangedEventArgs(Nothing, True))
+                Assert.IsFalse(split.Panel2Collapsed)
+                Assert.AreEqual(distance, split.SplitterDistance, 1)
+                Assert.AreEqual(split.Width - split.SplitterWidth - split.SplitterDistance, split.Panel2.Width)
+            End Using
+        End Sub
+
         ''' <summary>Libraries -> Circuits: a user feeder renamed in the tree (F2) keeps its new name on the tree after undo and redo, as the feeders' grid shows it.</summary>
         <TestMethod()> Public Sub CircuitsLibraryTreeShowsTheRenamedFeeder()
             Using pnl As New Libraries.UI.pnlLibCircuits, f As New Form

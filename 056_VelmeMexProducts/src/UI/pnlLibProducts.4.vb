@@ -431,7 +431,11 @@ Namespace UI
 				Return Not Me.splitMain.Panel2Collapsed
 			End Get
 			Set(value As Boolean)
+				' Mono lays a panel collapsed from the start out at its default size when it is shown, so the
+				' favourites take back the splitter distance they were given while hidden.
+				Dim distance As Integer = Me.splitMain.SplitterDistance
 				Me.splitMain.Panel2Collapsed = Not value
+				If value Then Me.splitMain.SplitterDistance = distance
 			End Set
 		End Property
 

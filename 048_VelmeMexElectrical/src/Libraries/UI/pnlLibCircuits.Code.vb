@@ -234,7 +234,13 @@ Namespace Libraries.UI
 
         Public Sub UpdateMyToolset(toolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
             ToolSet.UpdateToolState(toolKey, e)
-            If toolKey = "ViewFavorites" Then SplitLibrariesFavorites.Panel2Collapsed = Not DirectCast(ToolSet.GetTool("ViewFavorites"), StateButton).Checked
+            If toolKey = "ViewFavorites" Then
+                ' Mono lays a panel collapsed from the start out at its default size when it is shown, so the
+                ' favourites take back the splitter distance they were given while hidden.
+                Dim distance As Integer = SplitLibrariesFavorites.SplitterDistance
+                SplitLibrariesFavorites.Panel2Collapsed = Not DirectCast(ToolSet.GetTool("ViewFavorites"), StateButton).Checked
+                If Not SplitLibrariesFavorites.Panel2Collapsed Then SplitLibrariesFavorites.SplitterDistance = distance
+            End If
             EnableDisableTools()
         End Sub
 
