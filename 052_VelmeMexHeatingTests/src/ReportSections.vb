@@ -32,7 +32,7 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         table.Verify()
     End Sub
 
-    ''' <summary>A one-pipe loop's water flow, in its row and in the totals, reads in the circuit flow unit of its heading: G = Q / (1.163 × σ) l/h.</summary>
+    ''' <summary>A one-pipe loop's water flow, in its row and in the totals and on its calculation sheet, reads in the circuit flow unit of its heading: G = Q / (1.163 × σ) l/h.</summary>
     <TestMethod()> Public Sub OnePipeCircuits_LoopsWaterFlowInTheCircuitFlowUnit()
         Dim manifold = AddManifold(0, 0)
         Dim radiator = AddRadiator(3, 0)
@@ -47,6 +47,9 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         Dim texts = report.GetBody2Table(manifold).Cells.Select(Function(c) c.ToString).ToList
         Dim g = (route.Q / (1.163 * route.Sigma)).ToString("N1")
         Assert.AreEqual(2, texts.Where(Function(t) t = g).Count, $"G {g} l/h in: {String.Join(" | ", texts)}")
+        ' The circuit's calculation sheet gives the same flow in the same unit.
+        Dim sheet As New VelmeMex.Heating.Reports.OnePipeCalculations(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), prjh)
+        CollectionAssert.Contains(sheet.GetBody1Table(route).Cells.Select(Function(c) c.ToString).ToList, (route.Q / (1.163 * route.Sigma)).ToString("N2"))
     End Sub
 
     ''' <summary>A project that never set the buffer-tank break lists its branches without it.</summary>

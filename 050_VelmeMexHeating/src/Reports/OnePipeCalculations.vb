@@ -161,7 +161,7 @@ Namespace Reports
 				AddRow(table, _strings.LocalizedString("%%PipeLength%%"), "L", String.Format("{0:N2}", opc.Length), _unitL)
 				AddRow(table, _strings.LocalizedString("%%IncomingWaterTemp%%"), "θv", String.Format("{0:N1}", Thita_v), _unitT)
 				AddRow(table, _strings.LocalizedString("%%WaterTempDrop%%"), "σ=θv-θR", String.Format("{0:N1}", opc.Sigma), _unitT)
-				AddRow(table, _strings.LocalizedString("%%WaterSupply%%"), "G", String.Format("{0:N2}", opc.G), _unitG)
+				AddRow(table, _strings.LocalizedString("%%WaterSupply%%"), "G", String.Format("{0:N2}", opc.G_loop), _unitG)
 				AddRow(table, _strings.LocalizedString("%%ThermalLoad%%"), "Q=Gxσ", String.Format("{0:N0}", opc.Q), _unitP)
 				AddRow(table, _strings.LocalizedString("%%WaterVelocity%%"), "v", String.Format("{0:N2}", opc.V), _unitV)
 				AddRow(table, _strings.LocalizedString("%%FrictionLosses%%"), "r", String.Format("{0:N3}", opc.R), _unitR)
