@@ -190,6 +190,21 @@ Namespace Tests
             Assert.IsTrue(circuit.Cable.I2t > 0, $"I²t {circuit.Cable.I2t} at Ik {board.Ik} kA")
         End Sub
 
+        <TestMethod()> Public Sub ShortCircuitConditionTakesTheLetThroughEnergyOfA40AMCB()
+            ' Office building's Kitchen circuit on a B40 at DB1's Ik of 7.54 kA: its curve runs from
+            ' 56,250 A²s at 6 kA to 112,500 A²s at 10 kA, so on the log scales it reads
+            ' 56,250 × 2^(ln(7.54 / 6) / ln(10 / 6)) = 56,250 × 2^0.448 ≈ 76.7 kA²s.
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+            IO.File.Copy(Global.VelmeMex.Applications.Application.Current.Folders.StartupPath("sample_projects", "Office building.elecproj"), file)
+            Dim result As VelmeMex.Projects.Project.OpenProjectResult
+            Dim opened = CType(VelmeMex.Tests.TestBed.Current.OpenProject(file, result), ElectricalProject)
+            opened.Unlock()
+            IO.File.Delete(file)
+            Dim circuit = opened.PPCNode.GetSubPinakesRecursive()(0).AllCircuits.Single(Function(c) c.Load.Name = "Kitchen")
+            circuit.Cable.CalculateCable(True)
+            Assert.AreEqual(76.7, circuit.Cable.I2t, 0.1)
+        End Sub
+
         <TestMethod()> Public Sub CableTypePickedFromTheLibraryIsARecentOne()
             ' The IEC 60364 cable dialog lists the recent cable types; its library button adds one.
             Using frm As New Libraries.UI.frmSelectCableType(NodeTypeID.LowVoltage)
