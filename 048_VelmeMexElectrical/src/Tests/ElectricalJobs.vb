@@ -319,6 +319,43 @@ Namespace Tests
             Assert.IsTrue(CDbl(cells("Circuit.Cable.Iz").Value) >= CDbl(cells("Circuit.Cable.Ib").Value), $"Iz {cells("Circuit.Cable.Iz").Value} < Ib {cells("Circuit.Cable.Ib").Value}")
         End Sub
 
+        ''' <summary>Materials from library offers a feeder of the user's library beside the shipped ones: picked, it gives the circuit its materials, and Undo takes them back.</summary>
+        <TestMethod()> Public Sub CircuitsViewTakesMaterialsFromAUserFeeder()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim circuit = CType(grid.Rows(0).ChildBands(0).Rows(0).ListObject, UI.CircuitRow).Circuit
+            circuits.SelectBusBarElement(circuit, New List(Of BusbarElement) From {circuit})
+            Dim before = circuit.Materials.ToList
+            ' The user's feeder, as Libraries -> Circuits -> User saves it.
+            Dim userLib As New Feeders(VelmeMex.Libraries.LibraryType.User)
+            Dim category = userLib.GetFeederCategory(board.NodeVoltageCategory, FeederCategory.Types.Feeders, circuit.Phases)
+            Dim feeder As New Feeder With {.Code = "UF-10"}
+            feeder.MaterialGUIDs.Add(SwitchgearMaterials.SharedLib.GetDefaultMaterial(Material.DefaultMaterials.MCCB_3P_TMU).guid.ToString)
+            category.Feeders.Add(feeder) : userLib.Save()
+            Dim cmd As Undo.Command = Nothing
+            AddHandler circuits.DataChanged, Sub(c, sender) cmd = c
+            ' Select feeder: the user's feeder picked, then OK.
+            Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim frm = System.Windows.Forms.Application.OpenForms.OfType(Of UI.frmLibSelectFeeder).FirstOrDefault
+                                       If frm Is Nothing OrElse Not frm.Visible Then Return
+                                       timer.Stop()
+                                       frm.ListFeeders.SelectedItem = frm.ListFeeders.Items.Cast(Of Feeder).FirstOrDefault(Function(f) f.Code = "UF-10")
+                                       If frm.ListFeeders.SelectedItem Is Nothing Then frm.Cancel_Button.PerformClick() Else frm.OK_Button.PerformClick()
+                                   End Sub
+            timer.Start()
+            circuits.Action("materialsfromlib")
+            category.Feeders.Remove(feeder) : userLib.Save()
+            Assert.AreEqual(feeder.GetMaterials()(0), circuit.Materials.Single.LibMaterial)
+            cmd.Unexecute()
+            CollectionAssert.AreEqual(before, circuit.Materials.ToList)
+        End Sub
+
         <TestMethod()> Public Sub LOMViewHeadsItsColumns()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

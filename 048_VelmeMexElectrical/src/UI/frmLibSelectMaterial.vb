@@ -91,9 +91,9 @@ Namespace UI
     End Class
 
     ''' <summary>
-    ''' Picks a feeder (a ready set of switchgear materials) from the shared feeder library: the
-    ''' feeders of the panel's voltage level whose category has the given type and phases. The
-    ''' feeder passed in is preselected; the choice is read from Feeder after OK.
+    ''' Picks a feeder (a ready set of switchgear materials) from the shared and the user's feeder
+    ''' libraries: the feeders of the panel's voltage level whose category has the given type and
+    ''' phases. The feeder passed in is preselected; the choice is read from Feeder after OK.
     ''' </summary>
     Public Class frmLibSelectFeeder
         Inherits System.Windows.Forms.Form
@@ -119,10 +119,13 @@ Namespace UI
 
             Feeder = current
             Dim voltageCategory = If(voltage = NodeTypeID.MediumVoltage, VoltageCategories.SharedLib.MediumVoltage, VoltageCategories.SharedLib.LowVoltage)
-            For Each f As Feeder In Feeders.SharedLib.GetFeeders(voltageCategory)
+            ' The user's feeders, as last saved in the user library, are offered beside the shipped ones.
+            For Each f As Feeder In Feeders.SharedLib.GetFeeders(voltageCategory).Concat(New Feeders(VelmeMex.Libraries.LibraryType.User).GetFeeders(voltageCategory))
                 If f.Category IsNot Nothing AndAlso (f.Category.Type <> type OrElse f.Category.Phases <> phases) Then Continue For
                 ListFeeders.Items.Add(f)
             Next
+            ' A user feeder given from the caller's own copy of the user library stands for the one read here.
+            If current IsNot Nothing AndAlso Not ListFeeders.Items.Contains(current) Then current = If(ListFeeders.Items.Cast(Of Feeder).FirstOrDefault(Function(f) f.guid = current.guid AndAlso f.Code = current.Code), current)
             ' A feeder given but filtered out is still offered, so the current choice stays visible.
             If current IsNot Nothing AndAlso Not ListFeeders.Items.Contains(current) Then ListFeeders.Items.Insert(0, current)
             If current IsNot Nothing Then ListFeeders.SelectedItem = current
