@@ -391,7 +391,7 @@ Namespace Tools
             s.Floor = _project.Building.ActiveFloor
             If _Pinakas IsNot Nothing Then s.Pinakas = _Pinakas
             s.Room = _project.Building.Rooms.Where(Function(r) r.Floor Is s.Floor AndAlso r.Polyline.Includes(s.InsertionPoint)).FirstOrDefault
-            RaiseEvent UndoableCommand(New UndoCommands.ArchElementCommand(UndoableChange.AddToList(s, _project.Building.Elements), "Added_" & _SelectedSymbol.Name))
+            RaiseEvent UndoableCommand(New UndoCommands.ArchElementCommand(UndoableChange.AddToList(s, _project.Building.Elements), New Localization.LocalizedStrings($"Electrical\SymbolTool_{Applications.Application.Current.Language}").LocalizedString("AddSymbol", _SelectedSymbol.Name)))
             s.UpdateGeometry()
         End Sub
 
