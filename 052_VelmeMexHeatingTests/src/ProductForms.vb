@@ -185,6 +185,27 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ResetFamilyFromItsMenu_Undoable()
+        ' General → Project BIM libraries: a family's menu resets it to its library copy, which the tree then shows; undo
+        ' gives the project's own back.
+        Dim project As New VelmeMex.Heating.HeatingProject("ResetFamily", "")
+        Using pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project)
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            Dim node = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) TypeOf n.Tag Is RadiatorTable)
+            Dim table = CType(node.Tag, ModelTable)
+            tree.SelectedNode = node
+            node.ContextMenuStrip.Items(2).PerformClick()
+            Dim reset = project.GetProductTables(Categories.Radiators).Single(Function(t) t.guid = table.guid)
+            Assert.AreNotSame(table, reset)
+            Assert.AreSame(reset, tree.SelectedNode.Tag)
+            cmds.Single.Unexecute()
+            Assert.AreSame(table, project.GetProductTables(Categories.Radiators).Single(Function(t) t.guid = table.guid))
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

@@ -1917,7 +1917,7 @@ Namespace Tools
 						                                                                                                             CType(Me.DefaultModel, RadiatorModel))
 					
 					NewElm = New VelmeMex.Heating.Elements.Radiator(RadiatorName, p, ElementRotationAngle, Me.CurrentElevation +
-						                                        slabElevation, Me.ActiveProject.DefaultRadiatorTable, Me.DefaultRadiatorModel, ConnectionSettings,
+						                                        slabElevation, Me._RadiatorParameters.ModelTable, Me.DefaultRadiatorModel, ConnectionSettings,
 						                                      MyBuilding.ActiveFloor, room, ActiveProject) With {.ModelSizing = Piping.Elements.Sizing.Auto}
 					
 					DirectCast(NewElm, Radiator).SizeModel()

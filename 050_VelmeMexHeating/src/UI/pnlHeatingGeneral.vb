@@ -12,7 +12,8 @@ Namespace UI
 ''' (general data, engineers, report settings, units, climate, flats, hydronic settings with the piping systems,
 ''' emitter and underfloor settings, the project's product tables and accessories), and the panel
 ''' of the selected node on the right. Panels are created when their node is first selected,
-''' except the piping systems panel, which fills its part of the tree.
+''' except the piping systems panel, which fills its part of the tree, and the products panel, which shows
+''' the family of the first node selected.
 ''' </summary>
 Partial Public Class pnlHeatingGeneral
     Implements IDataChanger, IHasToolSet, ILocalizable, IReceivesActions, IRaisesGenericEvent, IHasHelp
@@ -37,6 +38,7 @@ Partial Public Class pnlHeatingGeneral
     Private _pnlPipingSystems As Piping.UI.pnlPipingSystems
 
     Private Const ProductsNodeName As String = "ProjectBIMlibraries"
+    Private ReadOnly _ProductsMenu As ContextMenuStrip = NewProductsMenu()
 #End Region
 
     Public Sub New(project As HeatingProject)
@@ -76,6 +78,10 @@ Partial Public Class pnlHeatingGeneral
             _pnlPipingSystems = New Piping.UI.pnlPipingSystems(_Project)
             RegisterPanel("Hydronic", _pnlPipingSystems)
             _pnlPipingSystems.LoadTreeNodes(hydronicNode)
+            Dim products = New pnlProjectProducts(ProjectTree, _Project)
+            AddHandler products.CanRemoveTable, AddressOf ProductsPanel_CanRemoveTable
+            AddHandler products.TableResetFromLibrary, Sub(oldTable, newTable, changes) _Project.ProjectLibrariesManager.ApplyResetProductTableChanges(oldTable, newTable, changes)
+            RegisterPanel(ProductsNodeName, products)
             LoadProductsSubTree(productsNode)
         End With
         ProjectTree.EndUpdate()
@@ -93,12 +99,48 @@ Partial Public Class pnlHeatingGeneral
         For Each c In Manager.Instance.ProductCategories
             Dim categoryNode = productsNode.Nodes.Add($"C:{CInt(c)}", Manager.Instance.GetLocalizedCategoryName(c), "Table", "Table")
             categoryNode.Tag = c
+            categoryNode.ContextMenuStrip = _ProductsMenu
             For Each t In _Project.GetProductTables(c)
                 Dim tableNode = categoryNode.Nodes.Add($"T:{t.guid}", t.FullName, "Table", "Table")
                 tableNode.Tag = t
+                tableNode.ContextMenuStrip = _ProductsMenu
                 If _Project.IsDefault(t) Then tableNode.NodeFont = New Font(ProjectTree.Font, FontStyle.Bold)
             Next
         Next
+    End Sub
+
+    ''' <summary>
+    ''' The menu of the products nodes: the products panel adds families of the libraries to the selected
+    ''' category, or removes the selected family or resets it to its library copy; the sub-tree is then rebuilt.
+    ''' </summary>
+    Private Function NewProductsMenu() As ContextMenuStrip
+        Dim menu As New ContextMenuStrip
+        menu.Items.Add(L("Add family", "Προσθήκη οικογένειας"), Imaging.Utils.GetImage("Common\Add.png"), Sub() ProductsAction("AddModelsTable"))
+        menu.Items.Add(L("Remove family", "Αφαίρεση οικογένειας"), Imaging.Utils.GetImage("Common\Delete.png"), Sub() ProductsAction("DeleteModelsTable"))
+        menu.Items.Add(L("Reset family", "Επαναφορά οικογένειας"), Imaging.Utils.GetImage("Common\update.png"), Sub() ProductsAction("ResetModelsTable"))
+        AddHandler menu.Opening, Sub() menu.Items.Cast(Of ToolStripItem).Skip(1).ToList.ForEach(Sub(i) i.Enabled = TypeOf ProjectTree.SelectedNode?.Tag Is ModelTable)
+        Return menu
+    End Function
+
+    Private Sub ProductsAction(cmd As String)
+        CType(_Panels(ProductsNodeName), IReceivesActions).Action(cmd)
+        Action("AfterRedo")
+    End Sub
+
+    ''' <summary>
+    ''' A right click selects the node before its menu opens, so that the menu acts on it.
+    ''' </summary>
+    Private Sub ProjectTree_MouseDown(sender As Object, e As MouseEventArgs) Handles ProjectTree.MouseDown
+        If e.Button = MouseButtons.Right Then ProjectTree.SelectedNode = If(ProjectTree.GetNodeAt(e.Location), ProjectTree.SelectedNode)
+    End Sub
+
+    ''' <summary>
+    ''' A family the project takes by default or uses (its elements, settings, piping) stays in the project.
+    ''' </summary>
+    Private Sub ProductsPanel_CanRemoveTable(table As ModelTable, ByRef lOK As Boolean, ByRef reason As ModelTable.CannotRemoveReason)
+        If _Project.IsDefault(table) Then reason = ModelTable.CannotRemoveReason.IsDefaultFamily
+        If _Project.TableUsages(table).Count > 0 Then reason = ModelTable.CannotRemoveReason.IsUsedInProject
+        lOK = reason = ModelTable.CannotRemoveReason.None
     End Sub
 
     Private Function GetTreeImageList() As ImageList
@@ -153,8 +195,6 @@ Partial Public Class pnlHeatingGeneral
                 panel = New PropertyGrid With {.SelectedObject = _Project.HeatingSettings}
             Case "UFH"
                 panel = New pnlFloorHeatingSettings(_Project, _Project.FloorHeatingSettings, _Project.Units)
-            Case ProductsNodeName
-                panel = New pnlProjectProducts(ProjectTree, _Project)
             Case "Accessories"
                 panel = New Piping.UI.pnlProjectAccessories(_Project, New ContextMenuStrip())
         End Select
