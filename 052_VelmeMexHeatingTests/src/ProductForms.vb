@@ -152,6 +152,22 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlLibProducts_SavedWithFavoritesShown_ModelsGridKeepsItsWidth()
+        ' The panel's splitters, saved with the favourites shown and restored at the next start, leave the models grid its width.
+        Dim widths As New List(Of Integer)
+        For Each start In {1, 2}
+            Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "") With {.Dock = DockStyle.Fill}, f As New Form With {.Name = "frmRefLibraries", .ClientSize = New Size(1200, 800)}
+                f.Controls.Add(pnl) : f.Show()
+                VelmeMex.Applications.WindowsForms.ControlsSettings.LoadSettings(pnl)
+                widths.Add(CType(pnl.Controls.Find("splitTableData", True)(0), SplitContainer).Panel1.Width)
+                pnl.FavoritesVisible = True
+                VelmeMex.Applications.WindowsForms.ControlsSettings.SaveSettings(f)
+            End Using
+        Next
+        Assert.IsTrue(widths(1) >= widths(0), String.Join(" -> ", widths))
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlLibProducts_RenameInUserLibrary_Undoable()
         ' A label edit renames a manufacturer of the user's library as one undoable change and gives Delete its shortcut
         ' back; an empty name is refused and the shipped library's families keep their names.

@@ -4,7 +4,7 @@ Partial Public Class ControlsSettings
 
     ''' <summary>
     ''' The reverse of LoadSettings: keeps the size and position of a form (when it is neither
-    ''' minimized nor maximized) and the distance of every splitter inside the control, under the
+    ''' minimized nor maximized) and the distance of every splitter inside the control tagged "savesize", under the
     ''' same keys LoadSettings reads, and writes the settings file. A file that cannot be written
     ''' is left as it was.
     ''' </summary>
@@ -15,10 +15,9 @@ Partial Public Class ControlsSettings
             Dim frm As Form = DirectCast(f, Form)
             If frm.WindowState = FormWindowState.Normal AndAlso frm.Name <> "" Then settings.FormSettings(frm.Name) = New FormSettings(frm)
         End If
-        Dim l As New List(Of Control)
-        Controls.GetControls(f, GetType(SplitContainer), l)
-        For Each ctrl As Control In l
-            Dim s As SplitContainer = DirectCast(ctrl, SplitContainer)
+        Dim l As New List(Of SplitContainer)
+        Controls.GetSplitters(f, l)
+        For Each s As SplitContainer In l
             settings(Controls.GetControlPathKey(s)) = s.SplitterDistance
         Next
         Try
