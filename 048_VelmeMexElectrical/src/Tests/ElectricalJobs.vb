@@ -393,7 +393,7 @@ Namespace Tests
         End Sub
 
         <TestMethod()> Public Sub ProjectFamiliesModelsGridKeepsItsSavedHeight()
-            ' The program saves every splitter's distance and restores it when the panel is shown.
+            ' The models grid's splitter is tagged "savesize": the program keeps its distance and restores it when the panel is shown.
             Dim project = CType(VelmeMex.Tests.TestBed.Current.project, VelmeMex.Products.IProjectWithProducts)
             Dim model = project.GetProductTables(VelmeMex.Products.Categories.Luminaires).SelectMany(Function(t) t.Models).First()
             Using frm As New Form With {.Name = "frmFamilies", .ClientSize = New Size(1000, 800)}
@@ -404,6 +404,7 @@ Namespace Tests
                 Dim split = products.Controls.OfType(Of SplitContainer).Single
                 Dim gridHeight = split.SplitterDistance
                 Applications.WindowsForms.ControlsSettings.SaveSettings(frm)
+                split.SplitterDistance = gridHeight \ 2
                 Applications.WindowsForms.ControlsSettings.LoadSettings(frm)
                 Assert.AreEqual(gridHeight, split.SplitterDistance)
             End Using

@@ -18,7 +18,7 @@ Namespace UI
         Implements IDataChanger, IRaisesGenericEvent, IReceivesActions, IHasToolSet, IHasHelp, ILocalizable, IProductsContainer
 
         ' Named, as the saved splitter distances (ControlsSettings) are kept under the names of their path.
-        Friend WithEvents splitTableData As New SplitContainer With {.Name = "splitTableData"}
+        Friend WithEvents splitTableData As New SplitContainer With {.Name = "splitTableData", .Tag = "savesize"}
         Friend WithEvents splitDrawings As New SplitContainer With {.Name = "splitDrawings"}
         Friend WithEvents splitter3D As New SplitContainer With {.Name = "splitter3D"}
         Friend WithEvents picDimensions As New PictureBox
