@@ -196,6 +196,42 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' Climate data: Select location... makes a city of the weather files library (Berlin) the
+    ''' project's location, with its design temperatures for the heat and cooling loads; undo gives
+    ''' the template's location back.
+    ''' </summary>
+    <TestMethod()> Public Sub ClimateData_SelectLocation_TakesACityOfTheWeatherFiles()
+        Using host As New Form, general As New VelmeMex.Heating.UI.pnlHeatingGeneral(prjh)
+            host.Controls.Add(general)
+            host.Show()
+            System.Windows.Forms.Application.DoEvents()
+            Dim cmd As VelmeMex.Undo.Command = Nothing
+            AddHandler general.DataChanged, Sub(c, sender) cmd = c
+            Dim tree = general.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            tree.SelectedNode = tree.Nodes("ClimateData")
+            ' Answers the dialog: Berlin's row, then OK.
+            Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim dlg = System.Windows.Forms.Application.OpenForms.OfType(Of VelmeMex.WeatherFiles.UI.frmSelectLibWeatherFiles).FirstOrDefault
+                                       If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                       timer.Stop()
+                                       Dim grid = CType(dlg.Controls.Find("GridLocations", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                       grid.ActiveRow = grid.Rows.First(Function(r) CType(r.ListObject, VelmeMex.WeatherFiles.Location).NameEnglish = "Berlin")
+                                       dlg.DialogResult = System.Windows.Forms.DialogResult.OK
+                                   End Sub
+            timer.Start()
+            CType(general.Controls.Find("buttonSelectLocation", True).Single, System.Windows.Forms.Button).PerformClick()
+            cmd.Execute()
+            Assert.AreEqual("Berlin", prjh.Location.NameEnglish)
+            Assert.AreEqual(prjh.Location.WinterDesign1_PERCENT_Twb, prjh.HeatingSettings.THITA_e)
+            Assert.AreEqual(prjh.Location.SummerDesign1_PERCENT_Tdb, prjh.CoolingSettings.OADBulbFromUser)
+            Assert.AreEqual(12, prjh.Location.ToAir.Count)
+            cmd.Unexecute()
+            Assert.AreEqual("Athens", prjh.Location.NameEnglish)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Each family of the shipped pipe, duct and manifold libraries, which carry the plan kinds of
     ''' pipe and manifold, has its library's category (the products panel reads it for the family's
     ''' grids); the product families, shipped and in the template, carry names in words.

@@ -142,6 +142,9 @@ Partial Public Class pnlHeatingGeneral
             Case "ClimateData"
                 Dim location As New WeatherFiles.UI.pnlLocation(_Project.Units)
                 If _Project.Location IsNot Nothing Then location.ActiveLocation = _Project.Location
+                Dim buttonSelect As New System.Windows.Forms.Button With {.Name = "buttonSelectLocation", .Text = L("Select location...", "Επιλογή τοποθεσίας..."), .Dock = DockStyle.Top, .Height = 28}
+                AddHandler buttonSelect.Click, Sub() SelectLocation(location)
+                location.Controls.Add(buttonSelect)
                 panel = location
             Case "Flats"
                 panel = New pnlFlats(_Project, New Tools.HeatingExtraTools(_Project))
@@ -161,6 +164,24 @@ Partial Public Class pnlHeatingGeneral
         If panel IsNot Nothing Then RegisterPanel(top.Name, panel)
         Return panel
     End Function
+
+    ''' <summary>
+    ''' The city picked from the weather files library (shipped or the user's) becomes the project's
+    ''' location, with the design temperatures the heat and cooling loads use, in one undoable step;
+    ''' its hourly outside air is built as on Open.
+    ''' </summary>
+    Private Sub SelectLocation(panel As WeatherFiles.UI.pnlLocation)
+        Using frm As New WeatherFiles.UI.frmSelectLibWeatherFiles(WeatherFiles.UI.SelectMode.SelectCity, _Project.Units)
+            If frm.ShowDialog(Me) <> DialogResult.OK OrElse frm.SelectedLocation Is Nothing Then Return
+            Dim changes = LocationTemperaturesSetter.CopySettingsToProject(frm.SelectedLocation, _Project).ToList
+            changes.Insert(0, New UndoableChange(_Project, "Location", frm.SelectedLocation))
+            Dim showLocation As Action = Sub()
+                                             _Project.CreateWeatherFileIfNeccessary()
+                                             panel.ActiveLocation = _Project.Location
+                                         End Sub
+            RaiseEvent DataChanged(New Command(L("Select location", "Επιλογή τοποθεσίας"), showLocation, changes.ToArray), Me)
+        End Using
+    End Sub
 
     ''' <summary>
     ''' Adds the panel to the right side and relays its changes and tool updates.
