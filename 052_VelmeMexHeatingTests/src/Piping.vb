@@ -967,4 +967,40 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreEqual(radiator1.Qmin + radiator2.Qmin, route.Q, 0.01)
         Assert.AreEqual(radiator1.thita_R, radiator2.thita_V, 0.001)
     End Sub
+
+    <TestMethod()>
+    Public Sub BranchOffADoublePipe_TheTrunkEndsAtTheTee_AndCarriesBothRadiators()
+        TestInitialize()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        ' Here the supply and return runs from the manifold to the radiator lie parallel, so a click
+        ' on one finds its twin.
+        Dim radiator1 = Abbreviations.AddRadiator(6.73, -2)
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+        Architectural.Tests.Abbreviations.Click(radiator1.GetUnconnectedDoublePipeConnectionPoint)
+        Dim trunk = radiator1.PipeRoute
+        Dim radiator2 = Abbreviations.AddRadiator(2, 2)
+        ' A branch of the loop tool from the trunk's supply pipe through the second radiator back
+        ' to its return pipe.
+        Abbreviations.ClickSinglePipeTool()
+        Abbreviations.ClickRibbonButton("PipeTypeBranch")
+        Dim supply = trunk.GetPipes(PipeRunningFluid.Supply).Where(Function(p) p.IsHorizontal).OrderByDescending(Function(p) p.Length).First
+        Dim [return] = trunk.GetPipes(PipeRunningFluid.Return).Where(Function(p) p.IsHorizontal).OrderByDescending(Function(p) p.Length).First
+        Architectural.Tests.Abbreviations.Click(supply.Polyline.FirstSegment.MidPoint)
+        Architectural.Tests.Abbreviations.Click(radiator2.GetUnconnectedDoublePipeConnectionPoint)
+        Architectural.Tests.Abbreviations.Click([return].Polyline.FirstSegment.MidPoint)
+        Assert.AreEqual(3, Abbreviations.prjh.PipeRoutes.Count)
+        Abbreviations.prjh.PipeRoutes.ToList.ForEach(Sub(pr) pr.Calculate())
+
+        ' The trunk now ends at the supply tee and carries both radiators' flow, as does the
+        ' manifold; undone, it ends at the first radiator again and carries its flow alone.
+        Assert.IsInstanceOfType(trunk.ToElement, GetType(PipeFitting))
+        Assert.AreEqual(radiator1.PipeRoute.G + radiator2.PipeRoute.G, trunk.G, 0.000001)
+        Assert.AreEqual(trunk.G, manifold.G, 0.000001)
+
+        VelmeMex.Tests.Abbreviations.PressUndoKey()
+        Assert.AreSame(radiator1, trunk.ToElement)
+        Abbreviations.prjh.PipeRoutes.ToList.ForEach(Sub(pr) pr.Calculate())
+        Assert.AreEqual(radiator1.G, VelmeMex.Units.UnitConverter.ChangeWaterFlowRateToCircuitWaterFlowRate(trunk.G, Abbreviations.prjh.Units.Unit_WaterFlowRate, Abbreviations.prjh.Units.Unit_CircuitWaterFlowRate), 0.000001)
+    End Sub
 End Class

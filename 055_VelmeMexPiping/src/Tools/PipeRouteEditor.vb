@@ -160,6 +160,9 @@ Public Class PipeRouteEditor
             For Each pipe In newPipesInRightRoute
                 changes.Add(New UndoableChange(pipe, NameOf(pipe.PipeRoute), rightPipeRoute, pipe.PipeRoute))
             Next
+            ' The split route's end moves to the new tee: the change brings the route to the end
+            ' lookup after the command, its undo and its redo.
+            changes.Add(New UndoableChange(splitRoute, NameOf(splitRoute.ToElement), splitRoute.ToElement, splitRoute.ToElement))
 
         Next
 
