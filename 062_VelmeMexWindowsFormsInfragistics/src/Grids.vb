@@ -42,7 +42,6 @@ Public Class Grids
     SingleChildren
     none
     DropDown
-    Editor
     ColumnConfigurator
     Editable
     EditMode
@@ -82,8 +81,9 @@ Public Class Grids
     AllowSaveLayout
     DefaultLayoutMode
     EditableGridStandardBehavior
-    ' Edit, Slave and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
-    ' a slave grid's owner takes its edits from XGrid's ChangedData (the circuits grid).
+    ' Editor is EditOnly; Edit, Slave and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
+    ' a slave or edit-only grid's owner takes its edits from XGrid's ChangedData (the circuits grid, the product families' models grids).
+    Editor = EditOnly
     [Edit] = Editor
     Slave = Editor
     ReadWrite = DataManipulator

@@ -357,6 +357,33 @@ Namespace Tests
             End Using
         End Sub
 
+        <TestMethod()> Public Sub ProjectFamilyModelRenameIsOneUndoableChange()
+            ' A model renamed in a project family's grid reaches the project as one command, which undoes it.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, VelmeMex.Products.IProjectWithProducts)
+            Dim model = project.GetProductTables(VelmeMex.Products.Categories.Transformers).SelectMany(Function(t) t.Models).First()
+            Dim oldName = model.Name
+            Using frm As New Form With {.ClientSize = New Size(1000, 800)}
+                Dim products As New VelmeMex.Products.UI.pnlProjectProducts(New TreeView, project) With {.Dock = DockStyle.Fill}
+                Dim commands As New List(Of Undo.Command)
+                AddHandler products.DataChanged, Sub(cmd, sender) commands.Add(cmd)
+                frm.Controls.Add(products)
+                frm.Show()
+                products.CurrentModel = model
+                Dim grid = CType(products.Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                ' The user clicks the model's name, types a new one and leaves the cell.
+                grid.ActiveCell = grid.ActiveRow.Cells("Name")
+                Dim view As DataGridView = grid
+                Assert.IsTrue(view.BeginEdit(True))
+                view.EditingControl.Text = "Renamed transformer"
+                view.EndEdit()
+                Application.DoEvents()
+                Assert.AreEqual("Renamed transformer", model.Name)
+                Assert.AreEqual(1, commands.Count)
+                commands(0).Unexecute()
+                Assert.AreEqual(oldName, model.Name)
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub IncomerViewOpens()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
