@@ -172,6 +172,7 @@ Public Class Sketches
         While grid Is Nothing
             Dim c = controls.Pop()
             grid = TryCast(c, WindowsForms.PropertiesGrid)
+            If grid IsNot Nothing AndAlso Not grid.BoundObjects.Contains(fcu) Then grid = Nothing
             For Each child As System.Windows.Forms.Control In c.Controls
                 controls.Push(child)
             Next
