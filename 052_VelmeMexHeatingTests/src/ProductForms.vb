@@ -222,6 +222,39 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ModelRename_OneUndoableChange()
+        ' General → Project BIM libraries: a model renamed in a radiator family's grid, and in a DHW boiler family's, reaches the
+        ' project as one command, which undoes it.
+        Dim project As New VelmeMex.Heating.HeatingProject("RenameModel", "")
+        Using frm As New Form With {.ClientSize = New Size(1000, 800)}, pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project) With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(pnl)
+            frm.Show()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            For Each category In {Categories.Radiators, Categories.DHWBoilers}
+                Dim table = project.GetProductTables(category).First(Function(t) t.Models.Count > 0)
+                tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) n.Tag Is table)
+                ' The family's models panel is brought to the front of the models area.
+                Dim grid = CType(CType(pnl.Controls.Find("splitTableData", True)(0), SplitContainer).Panel1.Controls(0).Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                Dim model = CType(grid.Rows(0).ListObject, Model), oldName = model.Name
+                ' The user clicks the model's name, types a new one and leaves the cell.
+                grid.ActiveCell = grid.Rows(0).Cells("Name")
+                Dim view As DataGridView = grid
+                Assert.IsTrue(view.BeginEdit(True))
+                view.EditingControl.Text = "Renamed"
+                view.EndEdit()
+                System.Windows.Forms.Application.DoEvents()
+                Assert.AreEqual("Renamed", model.Name, category.ToString)
+                Assert.AreEqual(1, cmds.Count, category.ToString)
+                cmds.Single.Unexecute()
+                Assert.AreEqual(oldName, model.Name, category.ToString)
+                cmds.Clear()
+            Next
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

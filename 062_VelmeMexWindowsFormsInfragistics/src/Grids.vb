@@ -43,14 +43,12 @@ Public Class Grids
     none
     DropDown
     ColumnConfigurator
-    Editable
     EditMode
     CheckboxSelection
     ReadOnlyEditable
     SingleRowInForm
     Options
     AddRemoveOnly
-    DataManipulator
     EditWithInsertAndDelete
     Allfunctions
     [Default]
@@ -81,10 +79,12 @@ Public Class Grids
     AllowSaveLayout
     DefaultLayoutMode
     EditableGridStandardBehavior
-    ' Editor is EditOnly; Edit, Slave and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
-    ' a slave or edit-only grid's owner takes its edits from XGrid's ChangedData (the circuits grid, the product families' models grids).
+    ' Editor is EditOnly and DataManipulator FullControl; Edit, Editable, Slave and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
+    ' a slave, edit-only or full-control grid's owner takes its edits from XGrid's ChangedData (the circuits grid, the product families' models grids).
     Editor = EditOnly
+    DataManipulator = FullControl
     [Edit] = Editor
+    Editable = Editor
     Slave = Editor
     ReadWrite = DataManipulator
   End Enum
