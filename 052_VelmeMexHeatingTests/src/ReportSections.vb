@@ -68,6 +68,26 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         CollectionAssert.IsSubsetOf({prjh.Name, "Two flats", "Papadopoulos Maria"}, texts)
     End Sub
 
+    ''' <summary>A PDF made before the heat load tab is visited prints the loads that tab shows: a new wall's surfaces are discovered and the loads calculated first.</summary>
+    <TestMethod()> Public Sub ProducePdf_PrintsTheHeatLoadTabsLoads()
+        VelmeMex.Architectural.Tests.Abbreviations.ClickBuildingModelRibbonTab()
+        VelmeMex.Architectural.Tests.Abbreviations.ClickWallTool()
+        VelmeMex.Architectural.Tests.Abbreviations.Click({0, 0}, {10, 0})
+        VelmeMex.Architectural.Tests.Abbreviations.ClickFinishContextMenuItem()
+        VelmeMex.Architectural.Tests.Abbreviations.ClickRoomTool()
+        VelmeMex.Architectural.Tests.Abbreviations.ClickBoxPoints(0, 0, 10, 10)
+        Dim pnl As New VelmeMex.Heating.UI.pnlProjectOutput(prjh)
+        CType(pnl.Controls.Find("ReportsTree", True).Single, TreeView).Nodes.Find("HeatLossesListEN12831", True).Single.Checked = True
+        Try
+            pnl.Action("producepdf")
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
+        Dim printed = prjh.Rooms.Single.PhiTI
+        ClickHeatLoadRibbonTab()
+        Assert.IsTrue(printed > 0)
+        Assert.AreEqual(prjh.Rooms.Single.PhiTI, printed)
+    End Sub
+
     ''' <summary>The bill of quantities' print preview writes its PDF (no viewer here to show it).</summary>
     <TestMethod()> Public Sub Quantities_PrintPreviewWritesThePdf()
         Dim start = Date.Now.AddSeconds(-1)

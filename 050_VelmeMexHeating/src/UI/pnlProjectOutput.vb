@@ -271,7 +271,15 @@ Partial Public Class pnlProjectOutput
 #End Region
 
 #Region "Production"
+    ''' <summary>
+    ''' The heat loads are brought up to date first, as the heat load tab does when it is activated.
+    ''' </summary>
     Private Sub Produce(fileType As FileType)
+        If _Project.SurfacesAreOutOfDate Then
+            Dim cmd = _Project.RediscoverSurfaces(AddressOf _Project.CalculateHeatLoad)
+            If cmd IsNot Nothing Then RaiseEvent DataChanged(cmd, Me)
+        End If
+        _Project.CalculateHeatLoad()
         UpdateDocumentSections()
         If Not _Document.Sections.Any Then
             MessageBox.Show(L("Check at least one report.", "Επιλέξτε τουλάχιστον ένα τεύχος."), L("Reports", "Τεύχη"), MessageBoxButtons.OK, MessageBoxIcon.Information)
