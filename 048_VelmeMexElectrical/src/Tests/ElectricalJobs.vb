@@ -392,6 +392,27 @@ Namespace Tests
             Assert.AreSame(grid.Rows(0), grid.ActiveRow)
         End Sub
 
+        <TestMethod()> Public Sub RemoveFamilySaysWhyTheFamilyStays()
+            ' General data -> Project BIM libraries: Remove family on the project's default family says why in words.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim table = VelmeMex.Products.Manager.Instance.ProductCategories.SelectMany(Function(c) project.GetProductTables(c)).First(Function(t) project.ElectricalSettings.IsDefault(t))
+            Dim shown As String = Nothing
+            Using pnl As New UI.pnlElectricalGeneral(project), f As New Form, timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                f.Controls.Add(pnl) : f.Show()
+                pnl.ProjectTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(table, pnl.ProjectTree.Nodes)
+                ' Reads the message box's text (Mono's MessageBoxForm keeps it in msgbox_text) and answers OK.
+                AddHandler timer.Tick, Sub()
+                                           Dim box = System.Windows.Forms.Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(m) m.GetType.Name = "MessageBoxForm")
+                                           If box Is Nothing Then Exit Sub
+                                           shown = CStr(box.GetType.GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).GetValue(box))
+                                           box.AcceptButton.PerformClick()
+                                       End Sub
+                timer.Start()
+                pnl.Action("DeleteModelsTable")
+            End Using
+            Assert.AreEqual("The family cannot be removed from the project: it is the project's default family.", shown)
+        End Sub
+
         <TestMethod()> Public Sub ProjectFamiliesModelsGridKeepsItsSavedHeight()
             ' The models grid's splitter is tagged "savesize": the program keeps its distance and restores it when the panel is shown.
             Dim project = CType(VelmeMex.Tests.TestBed.Current.project, VelmeMex.Products.IProjectWithProducts)

@@ -274,7 +274,7 @@ Namespace UI
             Dim reason As ModelTable.CannotRemoveReason = ModelTable.CannotRemoveReason.None
             RaiseEvent CanRemoveTable(t, lOK, reason)
             If Not lOK Then
-                MsgBox(SimpleLocalization.L("The family cannot be removed from the project: ", "Η οικογένεια δεν μπορεί να αφαιρεθεί από το έργο: ") & reason.ToString, MsgBoxStyle.Exclamation)
+                MsgBox(SimpleLocalization.L("The family cannot be removed from the project: ", "Η οικογένεια δεν μπορεί να αφαιρεθεί από το έργο: ") & ReasonText(reason), MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
             Dim tables = _project.GetProductTables(Manager.Instance.GetModelTableCategory(t))
@@ -282,6 +282,29 @@ Namespace UI
             _currentTable = Nothing
             ExecuteChanges(changes, "")
         End Sub
+
+        ''' <summary>
+        ''' In words, why the host keeps a family in the project (the reasons its CanRemoveTable handler gives).
+        ''' </summary>
+        Private Shared Function ReasonText(reason As ModelTable.CannotRemoveReason) As String
+            Select Case reason
+                Case ModelTable.CannotRemoveReason.IsDefaultFamily
+                    Return SimpleLocalization.L("it is the project's default family.", "είναι η προεπιλεγμένη οικογένεια του έργου.")
+                Case ModelTable.CannotRemoveReason.IsUsedInProject
+                    Return SimpleLocalization.L("models of it are used in the project.", "μοντέλα της χρησιμοποιούνται στο έργο.")
+                Case ModelTable.CannotRemoveReason.Is400vMotors
+                    Return SimpleLocalization.L("it is a family of motors rated 400 V or 230 V.", "είναι οικογένεια κινητήρων ονομαστικής τάσης 400 V ή 230 V.")
+                Case ModelTable.CannotRemoveReason.IsUniqueFamilyLVGenerator
+                    Return SimpleLocalization.L("it is the project's only family of low-voltage generator sets.", "είναι η μόνη οικογένεια ηλεκτροπαραγωγών ζευγών χαμηλής τάσης του έργου.")
+                Case ModelTable.CannotRemoveReason.IsUniqueFamilyMVGenerator
+                    Return SimpleLocalization.L("it is the project's only family of medium-voltage generator sets.", "είναι η μόνη οικογένεια ηλεκτροπαραγωγών ζευγών μέσης τάσης του έργου.")
+                Case ModelTable.CannotRemoveReason.IsUniqueFamilyLVTransformer
+                    Return SimpleLocalization.L("it is the project's only family of low-voltage transformers.", "είναι η μόνη οικογένεια μετασχηματιστών χαμηλής τάσης του έργου.")
+                Case ModelTable.CannotRemoveReason.IsUniqueFamilyMVTransformer
+                    Return SimpleLocalization.L("it is the project's only family of medium-voltage transformers.", "είναι η μόνη οικογένεια μετασχηματιστών μέσης τάσης του έργου.")
+            End Select
+            Return ""
+        End Function
 
         ''' <summary>
         ''' Replaces the selected family by the copy of the library that has its guid.
