@@ -437,6 +437,23 @@ Namespace Tests
             End Using
         End Sub
 
+        <TestMethod()> Public Sub ProjectFamilyResetShowsInTheGeneralTree()
+            ' Reset family replaces the family by its library copy: the General data tree's family node then holds the project's table, and after undo the old one again.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim oldTable = project.GetProductTables(VelmeMex.Products.Categories.Luminaires).First()
+            Using general As New UI.pnlElectricalGeneral(project)
+                Dim commands As New List(Of Undo.Command)
+                AddHandler general.DataChanged, Sub(cmd, sender) commands.Add(cmd)
+                Dim familyNode = Function() general.ProjectTree.Nodes.Find("T:" & oldTable.guid.ToString, True).Single
+                general.ProjectTree.SelectedNode = familyNode()
+                general.Action("ResetModelsTable")
+                Assert.AreSame(project.GetProductTables(VelmeMex.Products.Categories.Luminaires).Single(Function(t) t.guid = oldTable.guid), familyNode().Tag)
+                Assert.AreNotSame(oldTable, familyNode().Tag)
+                commands.Single.Unexecute()
+                Assert.AreSame(oldTable, familyNode().Tag)
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub IncomerViewOpens()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

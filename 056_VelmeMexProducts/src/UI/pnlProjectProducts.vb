@@ -323,9 +323,15 @@ Namespace UI
             ExecuteChanges(changes, "")
         End Sub
 
+        ''' <summary>
+        ''' Runs the changes as one command. Where it adds or removes a family, the host reloads the
+        ''' family nodes of its category ("reloadtablenodes") after it, its undo and its redo.
+        ''' </summary>
         Private Sub ExecuteChanges(changes As List(Of UndoableChange), description As String)
             If changes.Count = 0 Then Exit Sub
             Dim cmd As New Command(changes, description, Nothing, Nothing)
+            Dim table = changes.Select(Function(c) c.DataObject).OfType(Of ModelTable).FirstOrDefault
+            If table IsNot Nothing Then cmd.WithAfterDoUndoRedoAction(Sub() RaiseEvent GenericEvent(Me, "reloadtablenodes", Manager.Instance.GetModelTableCategory(table)))
             cmd.Execute()
             RaiseEvent DataChanged(cmd, Me)
         End Sub
