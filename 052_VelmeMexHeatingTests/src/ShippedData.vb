@@ -232,6 +232,18 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' Climate data: the shipped cities (the weather files library's five and the template's
+    ''' location) say monthly mean temperatures are given only where their months hold them.
+    ''' </summary>
+    <TestMethod()> Public Sub ClimateData_ShippedCities_ClaimNoMonthlyMeansTheyDoNotHold()
+        Dim library As New VelmeMex.WeatherFiles.Libraries.WeatherFiles(VelmeMex.Libraries.LibraryType.VelmeMex, prjh.Units)
+        Dim cities = library.Countries.SelectMany(Function(c) c.Locations.Cast(Of VelmeMex.WeatherFiles.Location)).Concat({prjh.Location}).ToList
+        Assert.AreEqual(6, cities.Count)
+        Dim claiming = cities.Where(Function(l) l.MonthMeanTemperaturesDefined AndAlso l.MonthlyRadiation.All(Function(r) r.Thita_e = 0))
+        Assert.AreEqual("", String.Join(", ", claiming.Select(Function(l) l.NameEnglish)))
+    End Sub
+
+    ''' <summary>
     ''' Each family of the shipped pipe, duct and manifold libraries, which carry the plan kinds of
     ''' pipe and manifold, has its library's category (the products panel reads it for the family's
     ''' grids); the product families, shipped and in the template, carry names in words.
