@@ -542,6 +542,28 @@ Public Class CoolingLoadPanel
     End Sub
 
     <TestMethod>
+    Public Sub RoomLightingGrid_EditQuantity_OneUndoableChange()
+        ' A room's load grid edit is one undoable change: Undo gives the old quantity back, Redo the new.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        ClickCoolingLoadRibbonTab()
+        SelectTreeNode("CoolingLoadTree", GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#N_Lighting")).Name)
+        Dim grid As DataGridView = FocusedPanelTester.GetGrid("GridRoomLighting").GridControl
+        Dim handle = grid.Handle
+        grid.CurrentCell = grid.Rows(0).Cells("Quantity")
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = "5"
+        grid.EndEdit()
+        System.Windows.Forms.Application.DoEvents()
+        Dim lighting = prjh.Rooms().Single.Lights.Single
+        Assert.AreEqual(5.0, lighting.Quantity, 0.001)
+        VelmeMex.Tests.Abbreviations.PressUndoKey()
+        Assert.AreEqual(2.0, lighting.Quantity, 0.001)
+        VelmeMex.Tests.Abbreviations.PressRedoKey()
+        Assert.AreEqual(5.0, lighting.Quantity, 0.001)
+    End Sub
+
+    <TestMethod>
     Public Sub RoomLoadGrids_EnglishCaptionsAndGroups()
         ' Each grid of a room's loads shows its columns under captions, the People grid's under the
         ' groups Activity, Number of people and Various, and the 24-hour grid each component's name

@@ -180,6 +180,7 @@ Partial Public Class pnlCoolingLoad
                                     End Sub)
         AddHandler grid.AfterSelectChange, Sub(s, e) EnableTools()
         AddHandler grid.AfterCellUpdate, Sub(s, e) AfterLoadsChanged()
+        AddHandler xGrid.ChangedData, Sub(s, cmd) RaiseEvent DataChanged(cmd.WithAfterUndoRedoAction(AddressOf AfterLoadsChanged), Me)
         xGrid.CurrentUnits = _Project.Units.GetUnitDescriptions(True)
         xGrid.Datasource = list
         ' The hours are captioned by their time, over the captions the strings give.
