@@ -222,6 +222,31 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ResetFamilyOfTheUserLibrary()
+        ' A family added from the user's library resets to that library's copy: its model renamed in the project gets its name back.
+        Dim project As New VelmeMex.Heating.HeatingProject("ResetUserFamily", "")
+        Dim userLib = Manager.Instance.GetCachedLibrary(Categories.Radiators, VelmeMex.Libraries.LibraryType.User, project.Units)
+        Dim family = VelmeMex.Reflection.CopyUtil.GetCopy(project.GetProductTables(Categories.Radiators).First)
+        family.guid = Guid.NewGuid
+        userLib.Tables.Add(family)
+        Try
+            Call New VelmeMex.Undo.Command(VelmeMex.Products.Util.CheckForTableAndAdd(project, family), "", Nothing, Nothing).Execute()
+            project.GetProductTables(Categories.Radiators).Single(Function(t) t.guid = family.guid).Models(0).Name = "Renamed"
+            Using pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project), timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+                tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) TypeOf n.Tag Is ModelTable AndAlso CType(n.Tag, ModelTable).guid = family.guid)
+                ' Closes the message that the family is not in the library, should it show.
+                AddHandler timer.Tick, Sub() System.Windows.Forms.Application.OpenForms.OfType(Of Form).Where(Function(f) f.Modal).ToList.ForEach(Sub(f) f.Close())
+                timer.Start()
+                tree.SelectedNode.ContextMenuStrip.Items(2).PerformClick()
+            End Using
+            Assert.AreEqual(family.Models(0).Name, project.GetProductTables(Categories.Radiators).Single(Function(t) t.guid = family.guid).Models(0).Name)
+        Finally
+            userLib.Tables.Remove(family)
+        End Try
+    End Sub
+
+    <TestMethod()>
     Public Sub ProjectBIMLibraries_ModelRename_OneUndoableChange()
         ' General → Project BIM libraries: a model renamed in a radiator family's grid, and in a DHW boiler family's, reaches the
         ' project as one command, which undoes it.

@@ -284,7 +284,7 @@ Namespace UI
         End Sub
 
         ''' <summary>
-        ''' Replaces the selected family by the copy of the library that has its guid.
+        ''' Replaces the selected family by the copy of the library (the shipped one, else the user's) that has its guid.
         ''' </summary>
         Private Sub ResetTable()
             Dim oldTable As ModelTable = _currentTable
@@ -292,6 +292,7 @@ Namespace UI
             Dim category As Categories = Manager.Instance.GetModelTableCategory(oldTable)
             Dim [lib] As ProductsLibrary = Manager.Instance.GetCachedLibrary(category, LibraryType.ProductsLibary, _project.Units)
             Dim libTable As ModelTable = If([lib] Is Nothing, Nothing, [lib].GetProductTableByGuid(oldTable.guid))
+            If libTable Is Nothing Then libTable = Manager.Instance.GetCachedLibrary(category, LibraryType.User, _project.Units).GetProductTableByGuid(oldTable.guid)
             If libTable Is Nothing Then
                 MsgBox(SimpleLocalization.L("The family is not in the library.", "Η οικογένεια δεν υπάρχει στη βιβλιοθήκη."), MsgBoxStyle.Exclamation)
                 Exit Sub
