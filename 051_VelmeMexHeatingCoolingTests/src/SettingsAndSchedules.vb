@@ -122,6 +122,28 @@ Public Class SettingsAndSchedules
     End Sub
 
     <TestMethod()>
+    Public Sub ScheduleCellEdit_UndoGivesTheOldValueBack()
+        ' The grid commits an edited cell at the row update after AfterCellUpdate, where the panel
+        ' records the change with the value the schedule still holds.
+        Heating.Tests.Abbreviations.ClickCoolingLoadRibbonTab()
+        VelmeMex.Tests.Abbreviations.SelectTreeNode("CoolingLoadTree", "Schedules")
+        Dim grid As DataGridView = VelmeMex.Tests.Abbreviations.FocusedPanelTester.GetGrid("GridSchedules").GridControl
+        Dim handle = grid.Handle
+        Dim schedule = CType(CType(grid.Rows(0).Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject, Schedule)
+        Dim oldValue = schedule.Percent8
+        Dim newValue = If(oldValue = 50, 40, 50)
+        grid.CurrentCell = grid.Rows(0).Cells("Percent8")
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = newValue.ToString
+        grid.EndEdit()
+        System.Windows.Forms.Application.DoEvents()
+        Assert.AreEqual(CDbl(newValue), schedule.Percent8, 0.001)
+
+        VelmeMex.Tests.Abbreviations.PressUndoKey()
+        Assert.AreEqual(oldValue, schedule.Percent8, 0.001)
+    End Sub
+
+    <TestMethod()>
     <Ignore("O clipboardSerializer δεν αντιγράφει σωστά τα TDictionary")>
     Public Sub CopyPasteSchedule()
         Heating.Tests.Abbreviations.ClickCoolingLoadRibbonTab()

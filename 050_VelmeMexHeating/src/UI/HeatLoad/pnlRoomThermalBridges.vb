@@ -214,8 +214,10 @@ Partial Public Class pnlRoomThermalBridges
 
     Private Sub _xGrid_ChangedData(sender As XControl, cmd As Command) Handles _xGrid.ChangedData
         If cmd IsNot Nothing AndAlso cmd.AfterDo Is Nothing Then cmd.WithAfterDoUndoRedoAction(AddressOf AfterChange)
+        ' A grid edit is raised before the row update that commits it to the thermal bridge: UpdateData commits it first.
+        If cmd IsNot Nothing AndAlso cmd.Executed Then GridThermalBridges.UpdateData()
         RaiseEvent DataChanged(cmd, sender)
-        ' A grid edit is applied before it is raised, so AfterDo does not run for it.
+        ' The grid applies its edit itself, so AfterDo does not run for it.
         If cmd IsNot Nothing AndAlso cmd.Executed Then AfterChange()
     End Sub
 #End Region
