@@ -141,6 +141,10 @@ Public Class SettingsAndSchedules
 
         VelmeMex.Tests.Abbreviations.PressUndoKey()
         Assert.AreEqual(oldValue, schedule.Percent8, 0.001)
+        ' Undo and Redo show the schedule's value in its cell.
+        Assert.AreEqual(oldValue, CDbl(grid.Rows(0).Cells("Percent8").Value), 0.001)
+        VelmeMex.Tests.Abbreviations.PressRedoKey()
+        Assert.AreEqual(CDbl(newValue), CDbl(grid.Rows(0).Cells("Percent8").Value), 0.001)
     End Sub
 
     <TestMethod()>

@@ -121,6 +121,8 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
         actions.Add("printpreview", AddressOf PrintReport)
         actions.Add("columnautofit", AddressOf AutoSizeColumns)
         actions.Add("exportexcel", AddressOf ExportToExcel)
+        actions.Add("afterundo", AddressOf UpdateAfterUndoRedo)
+        actions.Add("afterredo", AddressOf UpdateAfterUndoRedo)
 
         ' Commands match case-insensitively. Unknown commands return False and nothing runs, so
         ' the caller can tell the command was not handled here.
@@ -305,6 +307,14 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
             .ZoomExtents()
             .Redraw(True)
         End With
+    End Sub
+
+    ''' <summary>
+    ''' Shows the schedules again after undo or redo changed them: the grid's cells and the focused schedule's chart.
+    ''' </summary>
+    Private Sub UpdateAfterUndoRedo()
+        GridSchedules.Refresh()
+        UpdateChart()
     End Sub
 
     Private Sub AddToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddToolStripMenuItem.Click
