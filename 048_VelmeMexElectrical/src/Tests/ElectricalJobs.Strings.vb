@@ -76,7 +76,7 @@ Namespace Tests
             ' Every shipped cable type says in its Application row what it is for.
             Assert.IsFalse(Cables.SharedLib().GetAllCableTypes.Any(Function(t) t.Application = "English Application"))
             ' Words where keys or placeholders showed: a placed socket's and PV string's undo, the board tree's move items, the circuits library's
-            ' titles; then any align/distribute tooltip of two selected sockets not found, and any window or door row without a name.
+            ' titles, the circuits view's synchronize tool; then any align/distribute tooltip of two selected sockets not found, and any window or door row without a name.
             ClickToolAt("SocketsTool", New Geometry.Point(3, 3, 0))
             ClickToolAt("SocketsTool", New Geometry.Point(6, 4, 0))
             Dim shown As New List(Of String) From {VelmeMex.Tests.Abbreviations.frm.Toolset.GetTool("Undo").Tooltip}
@@ -88,13 +88,15 @@ Namespace Tests
             shown.AddRange({dist.cmnuMoveNodeUp.Text, dist.cmnuMoveNodeDown.Text})
             Dim circuits As New Localization.LocalizedStrings("electrical\pnlLibCircuits_English")
             shown.AddRange({circuits("MsgCategoryDuplicatesTitle"), circuits("ExportFileBrowseTitle")})
+            Dim circuitsView As New Localization.LocalizedStrings("electrical\pnlCircuits_English")
+            shown.Add(circuitsView("ToolSyncronizeCircuits"))
             PlanProject.Building.ActiveFloor.Selection.AddRange(PlanProject.Building.Elements.OfType(Of eSymbol).Reverse.Take(2))
             Dim multi = ClickToolAt("ArrowTool", Nothing).Toolset
             shown.AddRange(Architectural.UI.Editor2D.AlignmentToolNames.Select(Function(k) multi.GetTool(k).Tooltip).Where(Function(t) t.EndsWith(" not found")))
             PlanProject.Building.ActiveFloor.Selection.Clear()
             Dim opening = Localization.ResourceFiles.LoadLocalizedObjectInfo(New Architectural.Elements.Window().ResourceFile, "English")
             shown.AddRange({"U_mode_IndexName", "UmaxCategoryName", "OpeningType", "DoorType"}.Where(Function(k) Not opening.ContainsKey(k)))
-            Assert.AreEqual("Undo (Add Socket outlet 16 A with earth)|Undo (Add PV string)|Move node up|Move node down|Duplicate circuits|Export circuits to a library file", String.Join("|", shown))
+            Assert.AreEqual("Undo (Add Socket outlet 16 A with earth)|Undo (Add PV string)|Move node up|Move node down|Duplicate circuits|Export circuits to a library file|Synchronize circuits", String.Join("|", shown))
         End Sub
 
         ''' <summary>Libraries -> Switchgear materials heads each column of its category, subcategory, materials and sizes grids (but the makers' button columns and logo-headed columns).</summary>
