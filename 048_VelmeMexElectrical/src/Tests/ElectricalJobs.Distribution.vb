@@ -161,5 +161,32 @@ Namespace Tests
                 Assert.AreEqual(0.52, CDbl(panel.GridMeasurements.Rows(0).Cells("Zs").Value), 0.0001)
             End Using
         End Sub
+
+        ''' <summary>A reading typed into the inspection protocol's measurements grid is one undoable change.</summary>
+        <TestMethod()> Public Sub TypedReadingIsOneUndoableChange()
+            Dim project As New ElectricalProject("Job typed reading", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            Using frm As New Form, panel As New Installations.UI.pnlInspectionProtocol(project) With {.Dock = DockStyle.Fill}
+                Dim cmds As New List(Of Undo.Command)
+                AddHandler panel.DataChanged, Sub(c, sender) cmds.Add(c)
+                frm.Controls.Add(panel)
+                frm.Show()
+                panel.MyTree.SelectedNode = panel.MyTree.Nodes.Find($"P:{board.guid}", True).Single
+                Dim circuits = DirectCast(panel.Controls.Find("GridCircuits", True).Single, Infragistics.Win.UltraWinGrid.UltraGrid)
+                circuits.ActiveRow = circuits.Rows.Single(Function(r) r.ListObject Is circuit)
+                Dim view As DataGridView = panel.GridMeasurements
+                view.CurrentCell = view.Rows(0).Cells("Zs")
+                Assert.IsTrue(view.BeginEdit(True))
+                view.EditingControl.Text = "0.85"
+                view.EndEdit()
+                Application.DoEvents()
+                Assert.AreEqual(0.85, circuit.Measurement.Zs, 0.0001)
+                cmds.Single.Unexecute()
+                Assert.AreEqual(0.0, circuit.Measurement.Zs)
+                Assert.AreEqual(0.0, CDbl(panel.GridMeasurements.Rows(0).Cells("Zs").Value))
+            End Using
+        End Sub
     End Class
 End Namespace

@@ -132,6 +132,15 @@ Namespace Installations.UI
                 If col.DataType Is GetType(Double) Then col.Format = "N2"
             Next
         End Sub
+
+        ''' <summary>
+        ''' A reading typed into the measurements grid is one undoable change of the circuit's
+        ''' measurement (the grid writes the value itself); undo and redo show the measurement again.
+        ''' </summary>
+        Private Sub GridMeasurements_AfterCellUpdate(sender As Object, e As CellEventArgs) Handles GridMeasurements.AfterCellUpdate
+            Dim cmd As New Command(New UndoableChange(e.Cell.Row.ListObject, e.Cell.Column.Key, e.Cell.Value, e.Cell.OriginalValue), "", Sub(o) GridCircuits_AfterRowActivate(GridCircuits, EventArgs.Empty)) With {.Executed = True}
+            RaiseEvent DataChanged(cmd, Me)
+        End Sub
 #End Region
 
 #Region " Measurements "
