@@ -234,7 +234,7 @@ Public Class Grids
     Select Case GridMode
       ' View and remove-only modes use RowSelect, so a click selects the row instead of opening a
       ' cell editor. The edit modes mark the active cell with a bold font and a black border.
-      Case Grids.GridMode.ViewOnly, Grids.GridMode.[ReadOnly], Grids.GridMode.View, Grids.GridMode.NoEdit, Grids.GridMode.ListOnly, Grids.GridMode.Selecter, Grids.GridMode.Cards, Grids.GridMode.Dialog, Grids.GridMode.MultiRowDetail, Grids.GridMode.WithSortandFilter, Grids.GridMode.ActiveRow, Grids.GridMode.Big, Grids.GridMode.Grouped, Grids.GridMode.Layout, Grids.GridMode.Medium, Grids.GridMode.SingleChildren, Grids.GridMode.none, Grids.GridMode.DropDown, Grids.GridMode.Initial, Grids.GridMode.Library, Grids.GridMode.Browse, Grids.GridMode.ReadOnlyGrid, Grids.GridMode.[Select], Grids.GridMode.Selection, Grids.GridMode.SelectionWithMultipleSelection, Grids.GridMode.ScrollableSelectable, Grids.GridMode.SingleRow, Grids.GridMode.ViewSelect, Grids.GridMode.Grid, Grids.GridMode.NameDescription
+      Case Grids.GridMode.ViewOnly, Grids.GridMode.[ReadOnly], Grids.GridMode.View, Grids.GridMode.NoEdit, Grids.GridMode.ListOnly, Grids.GridMode.Selecter, Grids.GridMode.Cards, Grids.GridMode.Dialog, Grids.GridMode.MultiRowDetail, Grids.GridMode.WithSortandFilter, Grids.GridMode.ActiveRow, Grids.GridMode.Big, Grids.GridMode.Grouped, Grids.GridMode.Layout, Grids.GridMode.Medium, Grids.GridMode.SingleChildren, Grids.GridMode.none, Grids.GridMode.DropDown, Grids.GridMode.Initial, Grids.GridMode.Library, Grids.GridMode.Browse, Grids.GridMode.ReadOnlyGrid, Grids.GridMode.[Select], Grids.GridMode.Selection, Grids.GridMode.SelectionWithMultipleSelection, Grids.GridMode.ScrollableSelectable, Grids.GridMode.SingleRow, Grids.GridMode.ViewSelect, Grids.GridMode.Grid, Grids.GridMode.NameDescription, Grids.GridMode.Configuration
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
@@ -244,7 +244,7 @@ Public Class Grids
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No
         Layout.Override.CellClickAction = Global.Infragistics.Win.UltraWinGrid.CellClickAction.RowSelect
-      Case Grids.GridMode.EditOnly, Grids.GridMode.Editor, Grids.GridMode.ColumnConfigurator, Grids.GridMode.[Edit], Grids.GridMode.Editable, Grids.GridMode.EditMode, Grids.GridMode.CheckboxSelection, Grids.GridMode.ReadOnlyEditable, Grids.GridMode.SingleRowInForm, Grids.GridMode.Options, Grids.GridMode.SingleEdit, Grids.GridMode.EditEnabled, Grids.GridMode.Configuration
+      Case Grids.GridMode.EditOnly, Grids.GridMode.Editor, Grids.GridMode.ColumnConfigurator, Grids.GridMode.[Edit], Grids.GridMode.Editable, Grids.GridMode.EditMode, Grids.GridMode.CheckboxSelection, Grids.GridMode.ReadOnlyEditable, Grids.GridMode.SingleRowInForm, Grids.GridMode.Options, Grids.GridMode.SingleEdit, Grids.GridMode.EditEnabled
         Layout.Override.AllowUpdate = Global.Infragistics.Win.DefaultableBoolean.True
         Layout.Override.AllowDelete = Global.Infragistics.Win.DefaultableBoolean.False
         Layout.Override.AllowAddNew = Global.Infragistics.Win.UltraWinGrid.AllowAddNew.No

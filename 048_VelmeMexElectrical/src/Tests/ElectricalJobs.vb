@@ -517,6 +517,17 @@ Namespace Tests
             Assert.IsTrue(CType(dist.ActiveInterface, UI.pnlNodeData).ToolSet.GetTool("AddMaterial").Enabled)
         End Sub
 
+        ''' <summary>The top node's boards grid in the Panels view shows the boards' values and takes no edit.</summary>
+        <TestMethod()> Public Sub PanelsViewBoardsGridTakesNoEdit()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject).PPCNode, dist.MyTree.Nodes)
+            ShowView(dist, "DistributionViewPanels")
+            Dim view = CType(CType(dist.ActiveInterface, UI.pnlNodeData).Controls.Find("GridPanels", True)(0), DataGridView)
+            view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject Is board).Cells("IncomerCircuit.Cable.Length")
+            Assert.IsFalse(view.BeginEdit(True))
+        End Sub
+
         ''' <summary>Tab out of a board's Code box passes by the PV string's radios, which have no board to write to.</summary>
         <TestMethod()> Public Sub TabOutOfTheBoardsCodeBox()
             Dim board As Pinakas = Nothing
