@@ -462,6 +462,13 @@ Public Class Settings
         _DefaultProductTables.Remove(equipmentName)
         _DefaultProductTables.Add(equipmentName, New ObjectReference With {.Obj = table})
     End Sub
+
+    ''' <summary>
+    ''' The undoable changes that make newTable the default where oldTable is (a family reset to its library copy).
+    ''' </summary>
+    Public Function DefaultTableChanges(oldTable As VelmeMex.Products.ModelTable, newTable As VelmeMex.Products.ModelTable) As List(Of Undo.UndoableChange)
+        Return _DefaultProductTables.Values.Where(Function(r) r.Obj Is oldTable).Select(Function(r) New Undo.UndoableChange(r, "Obj", newTable, oldTable)).ToList
+    End Function
     Public ReadOnly Property DefaultProductTables As IEnumerable(Of VelmeMex.Products.ModelTable)
         Get
             ' Returns a new list, so later calls to SetAsDefault do not change a list already

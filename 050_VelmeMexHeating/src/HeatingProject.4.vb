@@ -277,6 +277,13 @@ Partial Public Class HeatingProject
         _DefaultProductTables.Add(equipmentName, New ObjectReference With {.Obj = table})
     End Sub
 
+    ''' <summary>
+    ''' The undoable changes that make newTable the default where oldTable is (a family reset to its library copy).
+    ''' </summary>
+    Public Function DefaultTableChanges(oldTable As ModelTable, newTable As ModelTable) As List(Of Undo.UndoableChange)
+        Return _DefaultProductTables.Values.Where(Function(r) r.Obj Is oldTable).Select(Function(r) New Undo.UndoableChange(r, "Obj", newTable, oldTable)).ToList
+    End Function
+
     Public ReadOnly Property DefaultRadiatorTable As Products.RadiatorTable
         Get
             ' The stored default must be of the property's table type. Another table type

@@ -222,6 +222,27 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ResetDefaultFamily_StaysTheDefault()
+        ' Reset family of the project's default radiator family makes its library copy the default in the same command; undo
+        ' gives the old family back as the default, redo the new.
+        Dim project As New VelmeMex.Heating.HeatingProject("ResetDefaultFamily", "")
+        Using pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project)
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            Dim table = project.DefaultRadiatorTable
+            tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) n.Tag Is table)
+            tree.SelectedNode.ContextMenuStrip.Items(2).PerformClick()
+            Dim reset = project.GetProductTables(Categories.Radiators).Single(Function(t) t.guid = table.guid)
+            Assert.AreSame(reset, project.DefaultRadiatorTable)
+            cmds.Single.Unexecute()
+            Assert.AreSame(table, project.DefaultRadiatorTable)
+            cmds.Single.Execute(True)
+            Assert.AreSame(reset, project.DefaultRadiatorTable)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub ProjectBIMLibraries_ResetFamilyOfTheUserLibrary()
         ' A family added from the user's library resets to that library's copy: its model renamed in the project gets its name back.
         Dim project As New VelmeMex.Heating.HeatingProject("ResetUserFamily", "")

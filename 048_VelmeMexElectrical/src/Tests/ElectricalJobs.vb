@@ -475,6 +475,25 @@ Namespace Tests
             End Using
         End Sub
 
+        <TestMethod()> Public Sub ProjectFamilyResetKeepsTheDefaultFamily()
+            ' Reset family of the default luminaire family makes its library copy the default in the same command; undo gives the old one back, redo the new.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim oldTable = project.ElectricalSettings.GetDefaultTable(VelmeMex.Products.Categories.Luminaires.ToString)
+            Using general As New UI.pnlElectricalGeneral(project)
+                Dim commands As New List(Of Undo.Command)
+                AddHandler general.DataChanged, Sub(cmd, sender) commands.Add(cmd)
+                general.ProjectTree.SelectedNode = general.ProjectTree.Nodes.Find("T:" & oldTable.guid.ToString, True).Single
+                general.Action("ResetModelsTable")
+                Dim newTable = project.GetProductTables(VelmeMex.Products.Categories.Luminaires).Single(Function(t) t.guid = oldTable.guid)
+                Assert.AreSame(newTable, project.ElectricalSettings.GetDefaultTable(VelmeMex.Products.Categories.Luminaires.ToString))
+                commands.Single.Unexecute()
+                Assert.AreSame(oldTable, project.ElectricalSettings.GetDefaultTable(VelmeMex.Products.Categories.Luminaires.ToString))
+                commands.Single.Execute(True)
+                Assert.AreSame(newTable, project.ElectricalSettings.GetDefaultTable(VelmeMex.Products.Categories.Luminaires.ToString))
+                commands.Single.Unexecute()
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub IncomerViewOpens()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

@@ -799,6 +799,7 @@ Public Partial Class pnlElectricalGeneral
     ''' </summary>
     Private Sub ProductsTableResetHandler(oldTable As ModelTable, newTable As ModelTable, changes As List(Of UndoableChange))
         _Project.ProjectLibrariesManager.ApplyResetProductTableChanges(oldTable, newTable, changes, False)
+        changes.AddRange(_Project.ElectricalSettings.DefaultTableChanges(oldTable, newTable))
     End Sub
 
 #End Region

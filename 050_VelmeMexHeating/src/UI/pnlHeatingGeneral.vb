@@ -81,6 +81,7 @@ Partial Public Class pnlHeatingGeneral
             Dim products = New pnlProjectProducts(ProjectTree, _Project)
             AddHandler products.CanRemoveTable, AddressOf ProductsPanel_CanRemoveTable
             AddHandler products.TableResetFromLibrary, Sub(oldTable, newTable, changes) _Project.ProjectLibrariesManager.ApplyResetProductTableChanges(oldTable, newTable, changes)
+            AddHandler products.TableResetFromLibrary, Sub(oldTable, newTable, changes) changes.AddRange(_Project.DefaultTableChanges(oldTable, newTable))
             RegisterPanel(ProductsNodeName, products)
             LoadProductsSubTree(productsNode)
         End With
