@@ -501,6 +501,7 @@ Partial Public Class XGrid
 
         '' Do the update
         '--------------------------
+        _SelfUpdate = True
         _Grid.DataBind()
         _Grid.DisplayLayout.Rows.Refresh(CType(1, RefreshRow), True)
         '' NOTE: databind() doesn't seem to work with ultraselect, because 2 bindingsources
@@ -515,6 +516,7 @@ Partial Public Class XGrid
             If selectedList.Contains(row.ListObject) Then row.Selected = True
             If Not activeRecord Is Nothing AndAlso activeRecord.Equals(row.ListObject) Then row.Activate()
         Next
+        _SelfUpdate = False
 
         _Grid.ActiveColScrollRegion.Position = xPos
         _Grid.ActiveRowScrollRegion.ScrollPosition = yPos

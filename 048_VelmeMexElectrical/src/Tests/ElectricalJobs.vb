@@ -299,6 +299,35 @@ Namespace Tests
             Assert.AreEqual(7.0, CType(row.ListObject, UI.CircuitRow).Circuit.Load.kW)
         End Sub
 
+        ''' <summary>Ctrl+Z of a power typed in the circuits grid, pressed in the boards view of the top node, gives the board its installed power and node text back; Ctrl+Y the edit again.</summary>
+        <TestMethod()> Public Sub CircuitsViewEditUndoneFromTheBoardsView()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim row = grid.Rows(0).ChildBands(0).Rows(0)
+            Dim kW = board.kWInstalled
+            Dim text = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(board, dist.MyTree.Nodes).Text
+            Dim view As DataGridView = grid
+            view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is row).Cells("Circuit.Load.kw")
+            view.BeginEdit(True)
+            view.EditingControl.Text = "7"
+            view.EndEdit()
+            Application.DoEvents()
+            Dim edited = board.kWInstalled
+            Dim top = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject).PPCNode
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(top, dist.MyTree.Nodes)
+            ShowView(dist, "DistributionViewPanels")
+            VelmeMex.Tests.Abbreviations.PressUndoKey()
+            Assert.AreEqual(kW, board.kWInstalled, 0.0001)
+            Assert.AreEqual(text, VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(board, dist.MyTree.Nodes).Text)
+            VelmeMex.Tests.Abbreviations.PressRedoKey()
+            Assert.AreEqual(edited, board.kWInstalled, 0.0001)
+        End Sub
+
         <TestMethod(), Timeout(60000)> Public Sub CircuitsViewShowsTheSynchronisedLoadAtOnce()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

@@ -75,7 +75,7 @@ Partial Public Class pnlCircuits
 
             ' Internal boards show power-loss percentages, and other boards show voltage-drop
             ' columns. Exactly one of each pair is visible.
-            If ActivePinakas.IsInteralPinakas Then
+            If ActivePinakas IsNot Nothing AndAlso ActivePinakas.IsInteralPinakas Then
                 .Columns("Circuit.Cable.Dumax").Hidden = True
                 .Columns("Circuit.Cable.PowerLossPercentMax").Hidden = False
                 .Columns("Circuit.Cable.Dutotal").Hidden = True
