@@ -505,7 +505,7 @@ Imports VelmeMex.TSystem.ComponentModel
         ' Example: [a, b, c, d], Obj b, Offset 2 gives NI 3; after removal the list is [a, c, d],
         ' 3 is past the end, so b is appended, giving [a, c, d, b].
         If NI >= 0 AndAlso NI < list.Count Then
-            MyCC.Add(RemoveFromList(Obj, list, Description:=Description))
+            MyCC.Add(RemoveFromList(Obj, list, Description:=Description, index:=CurrentIndex))
             ' The removal must come first, because AddObject skips objects already in the list.
             MyCC.Add(AddToList(Obj, list, Description:=Description, index:=NI))
         End If

@@ -181,5 +181,21 @@ Namespace Tests
         Assert.AreEqual(1, undoController.Commands.Count)
     End Sub
 
+    ''' <summary>
+    ''' Undo of a move puts the item back where it was, and Redo moves it again.
+    ''' </summary>
+    <TestMethod()> Public Sub UndoRedoMoveListObject()
+        Dim undoController As New UndoController(String.Empty, String.Empty)
+        Dim boards As New List(Of String)({"DB1", "DB2", "DB3"})
+        undoController.AddExecute(New Command(UndoableChange.MoveListObject(boards, "DB2", 1)))
+        CollectionAssert.AreEqual({"DB1", "DB3", "DB2"}, boards)
+
+        undoController.UndoLast()
+        CollectionAssert.AreEqual({"DB1", "DB2", "DB3"}, boards)
+
+        undoController.RedoLast()
+        CollectionAssert.AreEqual({"DB1", "DB3", "DB2"}, boards)
+    End Sub
+
 End Class
 End Namespace
