@@ -161,6 +161,43 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' UFH settings, fillet radii: after Ø16's radius is edited, Ctrl+Z (its Z let go after Ctrl)
+    ''' opens no editor on the next row, so a click on Ø25 and a value there is one change of Ø25.
+    ''' </summary>
+    <TestMethod()> Public Sub FloorHeatingSettings_RadiusGrid_TakesAClickAndValueAfterCtrlZ()
+        prjh.FloorHeatingSettings.DrawFillet = True
+        Using host As New Form With {.Size = New Size(900, 900)}, pnl As New VelmeMex.Heating.UI.pnlFloorHeatingSettings(prjh, prjh.FloorHeatingSettings, prjh.Units)
+            host.Controls.Add(pnl)
+            host.Show()
+            System.Windows.Forms.Application.DoEvents()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c, sender) cmds.Add(c)
+            Dim grid = CType(pnl.Controls.Find("GridPipeDNRads", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim radii = prjh.FloorHeatingSettings.PlineDNRads
+            Dim radius = grid.Columns("Radius").Index
+            Dim enter = Sub(row As Integer, text As String)
+                           grid.CurrentCell = grid(radius, row)
+                           grid.BeginEdit(True)
+                           grid.EditingControl.Text = text
+                           grid.EndEdit()
+                           System.Windows.Forms.Application.DoEvents()
+                       End Sub
+            enter(3, "0.12")
+            grid.CurrentCell = grid(radius, 4)
+            Dim keyUp = Message.Create(grid.Handle, &H101, New IntPtr(Keys.Z), IntPtr.Zero)
+            GetType(Control).GetMethod("ProcessKeyMessage", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {keyUp})
+            Dim cell = grid.GetCellDisplayRectangle(radius, 6, False)
+            GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)})
+            enter(grid.CurrentCell.RowIndex, "0.22")
+
+            Assert.AreEqual("0.12, 0.15, 0.22", String.Join(", ", radii(3).Radius, radii(4).Radius, radii(6).Radius))
+            Assert.AreEqual(2, cmds.Count)
+            cmds(1).Unexecute()
+            Assert.AreEqual(0.25, radii(6).Radius)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The template's location (Athens) lies in a climate zone of the project's national standard.
     ''' </summary>
     <TestMethod()> Public Sub NewProject_LocationHasAClimateZone()
