@@ -48,6 +48,9 @@ namespace HeatingDesignTests
 
 		public override void Reset()
 		{
+			// The main form replaced here is never closed, so its FormClosed never takes it off the
+			// message filters: left there, each old form would filter every later message.
+			if (mainForm != null) System.Windows.Forms.Application.RemoveMessageFilter(mainForm);
 			// The mock license must be set before the main form is built.
 			License.InitMock("Greek","HeatingDesign","Pro",999,"TestCustomer","UFHDryType,CoolingLoads,PsychrometricChart,DuctedFanCoilUnits");
 			mainForm = new frmProjectMain();
