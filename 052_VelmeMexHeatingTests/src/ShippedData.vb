@@ -198,6 +198,32 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' Construction types, layers: a click on a layer's row selector makes it the active layer, so
+    ''' Downwards turns on and moves that layer; Undo gives the order back.
+    ''' </summary>
+    <TestMethod()> Public Sub ConTypeLayers_RowSelectorClick_MovesThatLayer()
+        Dim ct = prjh.Building.ConstructionTypes.First(Function(c) c.Details.Count > 2)
+        Dim layers = ct.Details.ToList()
+        Using host As New Form With {.Size = New Size(900, 900)}, pnl As New VelmeMex.Architectural.UI.ConstructionTypes.pnlEditConType(Nothing, "TabBuildingEnvelope", True) With {.Dock = DockStyle.Fill, .Units = prjh.Units}
+            host.Controls.Add(pnl)
+            host.Show()
+            pnl.ActiveConstructionType = ct
+            System.Windows.Forms.Application.DoEvents()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c, sender) cmds.Add(c)
+            Dim grid = CType(pnl.Controls.Find("GridDetails", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim selector = grid.GetCellDisplayRectangle(-1, 1, False)
+            GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, selector.X + selector.Width \ 2, selector.Y + selector.Height \ 2, 0)})
+
+            Assert.IsTrue(pnl.ToolSet.GetTool("MoveDownLayer").Enabled)
+            pnl.Action("MoveDownLayer")
+            Assert.AreSame(layers(1), ct.Details(2))
+            cmds.Single().Unexecute()
+            CollectionAssert.AreEqual(layers, ct.Details.ToList())
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The template's location (Athens) lies in a climate zone of the project's national standard.
     ''' </summary>
     <TestMethod()> Public Sub NewProject_LocationHasAClimateZone()
