@@ -224,6 +224,24 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' Construction types, layers: Up moves the active cell to the layer above, one layer.
+    ''' </summary>
+    <TestMethod()> Public Sub ConTypeLayers_UpKey_MovesOneLayer()
+        Dim ct = prjh.Building.ConstructionTypes.First(Function(c) c.Details.Count > 4)
+        Using host As New Form With {.Size = New Size(900, 900)}, pnl As New VelmeMex.Architectural.UI.ConstructionTypes.pnlEditConType(Nothing, "TabBuildingEnvelope", True) With {.Dock = DockStyle.Fill, .Units = prjh.Units}
+            host.Controls.Add(pnl)
+            host.Show()
+            pnl.ActiveConstructionType = ct
+            System.Windows.Forms.Application.DoEvents()
+            Dim grid = CType(pnl.Controls.Find("GridDetails", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            grid.ActiveCell = grid.Rows(4).Cells("Thickness")
+            GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(Keys.Up)})
+
+            Assert.AreEqual(3, grid.ActiveRow.Index)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The template's location (Athens) lies in a climate zone of the project's national standard.
     ''' </summary>
     <TestMethod()> Public Sub NewProject_LocationHasAClimateZone()
