@@ -198,6 +198,40 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' UFH settings, fillet radii (no row selectors): after Ctrl+Z of Ø16's radius, a press near the
+    ''' bottom edge of Ø25's cell is a click on Ø25, not a row resize, so a value there is one change of Ø25.
+    ''' </summary>
+    <TestMethod()> Public Sub FloorHeatingSettings_RadiusGrid_TakesAClickOnACellsEdgeAfterCtrlZ()
+        prjh.FloorHeatingSettings.DrawFillet = True
+        Using host As New Form With {.Size = New Size(900, 900)}, pnl As New VelmeMex.Heating.UI.pnlFloorHeatingSettings(prjh, prjh.FloorHeatingSettings, prjh.Units)
+            host.Controls.Add(pnl)
+            host.Show()
+            System.Windows.Forms.Application.DoEvents()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c, sender) cmds.Add(c)
+            Dim grid = CType(pnl.Controls.Find("GridPipeDNRads", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim radius = grid.Columns("Radius").Index
+            grid.CurrentCell = grid(radius, 3)
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "0.12"
+            grid.EndEdit()
+            System.Windows.Forms.Application.DoEvents()
+            cmds(0).Unexecute()
+            System.Windows.Forms.Application.DoEvents()
+            Dim cell = grid.GetCellDisplayRectangle(radius, 6, False)
+            GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Bottom - 2, 0)})
+            Assert.AreEqual(6, grid.CurrentCell.RowIndex)
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "0.22"
+            grid.EndEdit()
+            System.Windows.Forms.Application.DoEvents()
+
+            Assert.AreEqual("0.15, 0.22", String.Join(", ", prjh.FloorHeatingSettings.PlineDNRads(3).Radius, prjh.FloorHeatingSettings.PlineDNRads(6).Radius))
+            Assert.AreEqual(2, cmds.Count)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Construction types, layers: a click on a layer's row selector makes it the active layer, so
     ''' Downwards turns on and moves that layer; Undo gives the order back.
     ''' </summary>
