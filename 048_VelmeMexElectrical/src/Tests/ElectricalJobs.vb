@@ -576,6 +576,22 @@ Namespace Tests
             Assert.IsFalse(view.BeginEdit(True))
         End Sub
 
+        ''' <summary>The Solar power node's PV strings grid lists the strings of every inverter and takes no edit.</summary>
+        <TestMethod()> Public Sub SolarPowerNodeListsThePVStrings()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewPanels")
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            dist.Action("addinverter")
+            dist.Action("addinverter")
+            dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(project.SolarPowerSources, dist.MyTree.Nodes)
+            Dim view = CType(CType(dist.ActiveInterface, UI.pnlNodeData).Controls.Find("GridPVStrings", True)(0), DataGridView)
+            CollectionAssert.AreEqual(project.GetPVStrings, view.Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject).ToList)
+            Assert.AreEqual(2, project.GetPVStrings.Select(Function(s) s.InverterName).Distinct.Count)
+            view.CurrentCell = view.Rows(0).Cells("CableLength")
+            Assert.IsFalse(view.BeginEdit(True))
+        End Sub
+
         ''' <summary>Tab out of a board's Code box passes by the PV string's radios, which have no board to write to.</summary>
         <TestMethod()> Public Sub TabOutOfTheBoardsCodeBox()
             Dim board As Pinakas = Nothing

@@ -132,7 +132,8 @@ Partial Public Class pnlNodeData
             _Controls.Update("")
 
             ' The boards under the selected node, for the grid shown on the supply, category and
-            ' floor nodes; the PV strings of the inverter or MPPT for solar nodes.
+            ' floor nodes; the PV strings of the inverter or MPPT for solar nodes, of every inverter
+            ' for the solar power node.
             Dim boards As New ExtendedList(Of Pinakas)
             If ActiveNode IsNot Nothing Then
                 boards.AddRange(ActiveNode.GetSubPinakesRecursive())
@@ -145,7 +146,7 @@ Partial Public Class pnlNodeData
             ElseIf _pnlDistribution.ActiveMPPT IsNot Nothing Then
                 _xGridPVStrings.Datasource = New ExtendedList(Of PVString)(_pnlDistribution.ActiveMPPT.SubNodes.OfType(Of PVString))
             Else
-                _xGridPVStrings.Datasource = New ExtendedList(Of PVString)
+                _xGridPVStrings.Datasource = ActiveProject.GetPVStrings
             End If
 
             ' A board shows the materials of its incomer in the picture strip, where the material
