@@ -49,7 +49,6 @@ Public Class Grids
     SingleRowInForm
     Options
     AddRemoveOnly
-    EditWithInsertAndDelete
     Allfunctions
     [Default]
     Extended
@@ -79,14 +78,15 @@ Public Class Grids
     AllowSaveLayout
     DefaultLayoutMode
     EditableGridStandardBehavior
-    ' Editor is EditOnly and DataManipulator FullControl; Edit, Editable, Slave and ReadWrite are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
-    ' a slave, edit-only or full-control grid's owner takes its edits from XGrid's ChangedData (the circuits grid, the product families' models grids).
+    ' Editor is EditOnly and DataManipulator FullControl; Edit, Editable, Slave, ReadWrite and EditWithInsertAndDelete are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
+    ' a slave, edit-only or full-control grid's owner takes its edits from XGrid's ChangedData (the circuits grid, the product families' models grids, the loads settings grid).
     Editor = EditOnly
     DataManipulator = FullControl
     [Edit] = Editor
     Editable = Editor
     Slave = Editor
     ReadWrite = DataManipulator
+    EditWithInsertAndDelete = DataManipulator
   End Enum
 
   ''' <summary>

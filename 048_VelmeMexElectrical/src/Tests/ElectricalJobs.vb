@@ -487,6 +487,32 @@ Namespace Tests
             End Using
         End Sub
 
+        <TestMethod()> Public Sub LoadsSettingsGroupRenameIsOneUndoableChange()
+            ' A load group renamed in General data's loads settings grid reaches the project as one command, which undoes and redoes it.
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim group = project.AbsorbedPower.LoadCriticalities(0)
+            Dim oldName = group.Name
+            Using frm As New Form With {.ClientSize = New Size(1000, 800)}
+                Dim loads As New UI.pnlElectricalLoadKinds(project) With {.Dock = DockStyle.Fill}
+                Dim commands As New List(Of Undo.Command)
+                AddHandler loads.DataChanged, Sub(cmd, sender) commands.Add(cmd)
+                frm.Controls.Add(loads)
+                frm.Show()
+                Dim view As DataGridView = CType(loads.Controls.Find("GridFortiaKinds", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) TypeOf r.Tag Is Infragistics.Win.UltraWinGrid.UltraGridRow AndAlso CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject Is group).Cells("Name")
+                Assert.IsTrue(view.BeginEdit(True))
+                view.EditingControl.Text = "Y3"
+                view.EndEdit()
+                Application.DoEvents()
+                Assert.AreEqual(1, commands.Count)
+                commands(0).Unexecute()
+                Assert.AreEqual(oldName, group.Name)
+                commands(0).Execute(True)
+                Assert.AreEqual("Y3", group.Name)
+                commands(0).Unexecute()
+            End Using
+        End Sub
+
         <TestMethod()> Public Sub ProjectFamilyResetShowsInTheGeneralTree()
             ' Reset family replaces the family by its library copy: the General data tree's family node then holds the project's table, and after undo the old one again.
             Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
