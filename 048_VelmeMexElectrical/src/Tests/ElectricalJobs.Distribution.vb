@@ -188,5 +188,36 @@ Namespace Tests
                 Assert.AreEqual(0.0, CDbl(panel.GridMeasurements.Rows(0).Cells("Zs").Value))
             End Using
         End Sub
+
+        ''' <summary>Undo and Redo of a remark taken from the library show the model's text in the remark box.</summary>
+        <TestMethod()> Public Sub RemarkFromLibraryUndoShowsTheModelsText()
+            Dim project As New ElectricalProject("Job remark from library", ElectricalStandard.IEC60364, "")
+            Dim a = "Remark " & Guid.NewGuid.ToString("N")
+            Using frm As New Form, panel As New Installations.UI.pnlInspectionProtocol(project) With {.Dock = DockStyle.Fill}, timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                Dim cmds As New List(Of Undo.Command)
+                AddHandler panel.DataChanged, Sub(c, sender) cmds.Add(c)
+                frm.Controls.Add(panel)
+                frm.Show()
+                ' The library's message and its list of texts are answered with OK, the list with text A picked.
+                AddHandler timer.Tick, Sub()
+                                           Dim dlg = System.Windows.Forms.Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal AndAlso f.AcceptButton IsNot Nothing)
+                                           If dlg Is Nothing Then Return
+                                           Dim lst = dlg.Controls.OfType(Of ListBox).FirstOrDefault
+                                           If lst IsNot Nothing Then lst.SelectedItem = a
+                                           dlg.AcceptButton.PerformClick()
+                                       End Sub
+                timer.Start()
+                panel.TabTests.Tab.Selected = True
+                project.InspectionProtocol.TestingCheckRemarks = a
+                panel.btnTestsToLib.PerformClick()
+                project.InspectionProtocol.TestingCheckRemarks = "B"
+                panel.btnTestsFromLib.PerformClick()
+                Assert.AreEqual(a, panel.TextTESTING_CHECK_REMARKS.Text)
+                cmds.Single.Unexecute()
+                Assert.AreEqual("B", panel.TextTESTING_CHECK_REMARKS.Text)
+                cmds.Single.Execute(True)
+                Assert.AreEqual(a, panel.TextTESTING_CHECK_REMARKS.Text)
+            End Using
+        End Sub
     End Class
 End Namespace

@@ -266,7 +266,7 @@ Namespace Installations.UI
                 lst.SelectedIndex = 0
                 If frm.ShowDialog(Me) <> DialogResult.OK OrElse lst.SelectedItem Is Nothing Then Return
                 Dim oldValue = CallByName(_Project.InspectionProtocol, propertyName, CallType.Get)
-                Dim cmd As New Command(New UndoableChange(_Project.InspectionProtocol, propertyName, CStr(lst.SelectedItem), oldValue), propertyName)
+                Dim cmd As New Command(New UndoableChange(_Project.InspectionProtocol, propertyName, CStr(lst.SelectedItem), oldValue), propertyName, Sub(o) _Controls.Update(""))
                 cmd.Execute()
                 RaiseEvent DataChanged(cmd, Me)
                 _Controls.Update("")
