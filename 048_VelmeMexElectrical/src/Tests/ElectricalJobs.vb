@@ -280,6 +280,24 @@ Namespace Tests
             Assert.IsFalse(rows(0).Selected)
         End Sub
 
+        ''' <summary>Up from a circuit's cell goes to its busbar's row, and Down from there back to the circuit, one row each.</summary>
+        <TestMethod()> Public Sub CircuitsViewUpAndDownMoveOverTheBusbarRow()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim row = grid.Rows(0).ChildBands(0).Rows(0)
+            grid.ActiveCell = row.Cells("Circuit.Load.kw")
+            Dim press = Sub(k As Keys) GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(k)})
+            press(Keys.Up)
+            Assert.AreSame(grid.Rows(0), grid.ActiveRow)
+            press(Keys.Down)
+            Assert.AreSame(row, grid.ActiveRow)
+        End Sub
+
         <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
