@@ -102,6 +102,12 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTabPageControl() { UseVisualStyleBackColor = true; }
         public UltraTab Tab { get; internal set; }
         public UltraTabControlBase TabControl { get { return Tab?.TabControl; } }
+        // While the designer builds the tab control (BeginInit to EndInit) a page keeps the size its
+        // controls are laid out in, so that what they anchor is measured from it.
+        protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
+        {
+            if (!((Parent as UltraTabControlBase)?._initializing ?? false)) base.SetBoundsCore(x, y, width, height, specified);
+        }
     }
 
     /// <summary>Controls shown on every tab's page.</summary>
@@ -133,7 +139,8 @@ namespace Infragistics.Win.UltraWinTabControl
     /// <summary>Common part of the tab control and the tab strip.</summary>
     public class UltraTabControlBase : TabControl, ISupportInitialize
     {
-        bool _syncing, _initializing, _quiet;
+        bool _syncing, _quiet;
+        internal bool _initializing;
         UltraTab _lastSelected;
         UltraTabSharedControlsPage _shared;
 

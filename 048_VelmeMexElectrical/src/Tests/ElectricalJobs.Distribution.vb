@@ -162,6 +162,17 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>The boxes of the inspection protocol's "3. Measurements" tab keep their designer's margins to its page, so their library buttons lie on it.</summary>
+        <TestMethod()> Public Sub InspectionProtocolMeasurementBoxesFitTheirPage()
+            Dim project As New ElectricalProject("Job measurement boxes", ElectricalStandard.IEC60364, "")
+            Using frm As New Form, panel As New Installations.UI.pnlInspectionProtocol(project) With {.Dock = DockStyle.Fill}
+                frm.Controls.Add(panel)
+                frm.Show()
+                Assert.AreEqual(2, panel.TabGrounding.ClientSize.Width - panel.GroupBox31.Right, panel.GroupBox31.Bounds.ToString)
+                Assert.AreEqual(6, panel.TabGrounding.ClientSize.Width - panel.GroupBox35.Right, panel.GroupBox35.Bounds.ToString)
+            End Using
+        End Sub
+
         ''' <summary>A reading typed into the inspection protocol's measurements grid is one undoable change.</summary>
         <TestMethod()> Public Sub TypedReadingIsOneUndoableChange()
             Dim project As New ElectricalProject("Job typed reading", ElectricalStandard.IEC60364, "")
