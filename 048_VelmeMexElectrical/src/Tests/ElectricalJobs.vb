@@ -505,8 +505,8 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>A load group renamed in General data's loads settings grid reaches the project as one command, which undoes and redoes it.</summary>
         <TestMethod()> Public Sub LoadsSettingsGroupRenameIsOneUndoableChange()
-            ' A load group renamed in General data's loads settings grid reaches the project as one command, which undoes and redoes it.
             Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
             Dim group = project.AbsorbedPower.LoadCriticalities(0)
             Dim oldName = group.Name
