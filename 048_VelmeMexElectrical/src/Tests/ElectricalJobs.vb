@@ -298,6 +298,20 @@ Namespace Tests
             Assert.AreSame(row, grid.ActiveRow)
         End Sub
 
+        ''' <summary>Down from a click on the busbar row makes a cell of the circuit below it current, so a typed digit edits that circuit.</summary>
+        <TestMethod()> Public Sub CircuitsViewDownFromTheBusbarRowActivatesACircuitCell()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            grid.ActiveCell = grid.Rows(0).Cells("BusBar.Name")
+            GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(Keys.Down)})
+            Assert.AreSame(grid.Rows(0).ChildBands(0).Rows(0), grid.ActiveCell.Row)
+        End Sub
+
         <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
