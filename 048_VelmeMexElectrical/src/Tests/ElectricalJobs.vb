@@ -326,7 +326,8 @@ Namespace Tests
             circuits.Action("insertcircuit")
             Application.DoEvents()
             Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
-            Dim row = grid.Rows(0).ChildBands(0).Rows(0)
+            ' The circuit the insert made and activated: the first may already hold a neighbour test's power.
+            Dim row = grid.ActiveRow
             Dim kW = board.kWInstalled
             Dim text = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(board, dist.MyTree.Nodes).Text
             Dim view As DataGridView = grid
@@ -344,6 +345,27 @@ Namespace Tests
             Assert.AreEqual(text, VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(board, dist.MyTree.Nodes).Text)
             VelmeMex.Tests.Abbreviations.PressRedoKey()
             Assert.AreEqual(edited, board.kWInstalled, 0.0001)
+        End Sub
+
+        ''' <summary>A circuit's power cell whose editor is left as it opened records no undo step and leaves the project unchanged.</summary>
+        <TestMethod()> Public Sub CircuitsViewEditorLeftUnchangedRecordsNothing()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim main = VelmeMex.Tests.TestBed.Current.mainForm
+            main.Dirty = False
+            Dim steps = main.NumberOfUndoableActions
+            Dim view As DataGridView = grid
+            view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is grid.ActiveRow).Cells("Circuit.Load.kw")
+            Assert.IsTrue(view.BeginEdit(True))
+            view.EndEdit()
+            Application.DoEvents()
+            Assert.AreEqual(steps, main.NumberOfUndoableActions)
+            Assert.IsFalse(main.Dirty)
         End Sub
 
         <TestMethod(), Timeout(60000)> Public Sub CircuitsViewShowsTheSynchronisedLoadAtOnce()
