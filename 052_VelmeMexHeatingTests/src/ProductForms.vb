@@ -301,6 +301,33 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ModelsMenuCopyPaste_OneUndoableChange()
+        ' General → Project BIM libraries: a right-click on a radiator model opens the Cut/Copy/Paste models menu, in words;
+        ' its Copy and Paste add a "Copy of" model to the family as one command, which undoes it.
+        Dim project As New VelmeMex.Heating.HeatingProject("CopyModel", "")
+        Using frm As New Form With {.ClientSize = New Size(1000, 800)}, pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project) With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(pnl)
+            frm.Show()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            Dim table = project.GetProductTables(Categories.Radiators).First(Function(t) t.Models.Count > 0)
+            tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) n.Tag Is table)
+            Dim grid = CType(CType(pnl.Controls.Find("splitTableData", True)(0), SplitContainer).Panel1.Controls(0).Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim count = table.Models.Count, name = CType(grid.Rows(1).ListObject, Model).Name
+            grid.ActiveCell = grid.Rows(1).Cells("Name")
+            Dim menu = grid.ContextMenuStrip
+            Assert.AreEqual("Cut models|Copy models|Paste models", String.Join("|", menu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text)))
+            menu.Items(1).PerformClick()
+            menu.Items(2).PerformClick()
+            Assert.AreEqual(count + 1, table.Models.Count)
+            Assert.AreEqual("Copy of " & name, table.Models.Last.Name)
+            cmds.Single.Unexecute()
+            Assert.AreEqual(count, table.Models.Count)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

@@ -23,7 +23,7 @@ Public Class XToolStripMenuItem
     Public Sub Localize(Language As String) Implements XControls.ILocalizable.Localize
         ' Language codes are lower-cased before lookup, so the outer dictionary must use
         ' lower-case keys. The inner dictionary is keyed by the item's Name.
-        If _Translations.ContainsKey(Language.ToLowerInvariant) AndAlso
+        If _Translations IsNot Nothing AndAlso _Translations.ContainsKey(Language.ToLowerInvariant) AndAlso
            _Translations(Language.ToLowerInvariant).ContainsKey(_ToolstripMenuItem.Name) Then
             _ToolstripMenuItem.Text = _Translations(Language.ToLowerInvariant)(_ToolstripMenuItem.Name)
         Else

@@ -47,6 +47,7 @@ Partial Class pnlProductModels
         '
         'GridModels
         '
+        Me.GridModels.ContextMenuStrip = Me.cmnuModels
         Appearance9.BackColor = System.Drawing.SystemColors.Window
         Appearance9.BorderColor = System.Drawing.SystemColors.InactiveCaption
         Me.GridModels.DisplayLayout.Appearance = Appearance9

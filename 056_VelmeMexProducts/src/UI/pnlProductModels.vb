@@ -376,6 +376,10 @@ Public Class pnlProductModels
         End If
     End Sub
 
+    Private Sub cmnuModels_Click(sender As Object, e As EventArgs) Handles cmnuCutModels.Click, cmnuCopyModels.Click, cmnuPasteModels.Click
+        Action(CType(sender, ToolStripItem).Name)
+    End Sub
+
 
 #End Region
 

@@ -408,6 +408,10 @@ Namespace UI
                     If lcut Then changes.Add(UndoableChange.RemoveFromList(row.ListObject, _currentTable.Models))
                 End If
             Next
+            If models.Count = 0 AndAlso GridModels.ActiveRow IsNot Nothing AndAlso TypeOf GridModels.ActiveRow.ListObject Is Model Then
+                models.Add(CType(GridModels.ActiveRow.ListObject, Model))
+                If lcut Then changes.Add(UndoableChange.RemoveFromList(GridModels.ActiveRow.ListObject, _currentTable.Models))
+            End If
             If models.Count = 0 Then Exit Sub
             _clipSer.SendToClipboardWithinClipboardData(ClipboardFormat(), models, lcut)
             ExecuteChanges(changes, "")

@@ -550,6 +550,10 @@ Public Class pnlHeatingModels
         End If
     End Sub
 
+    Private Sub cmnuModels_Click(sender As Object, e As EventArgs) Handles cmnuCutModels.Click, cmnuCopyModels.Click, cmnuPasteModels.Click
+        Action(CType(sender, ToolStripItem).Name)
+    End Sub
+
     Private Sub GridModels_ContextMenuChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridModels.ContextMenuChanged
 
     End Sub

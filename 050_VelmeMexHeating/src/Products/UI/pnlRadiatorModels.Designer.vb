@@ -61,6 +61,7 @@ Partial Class pnlRadiatorModels
         '
         'GridModels
         '
+        Me.GridModels.ContextMenuStrip = Me.cmnuModels
         Appearance1.BackColor = System.Drawing.SystemColors.Window
         Appearance1.BorderColor = System.Drawing.SystemColors.InactiveCaption
         Me.GridModels.DisplayLayout.Appearance = Appearance1

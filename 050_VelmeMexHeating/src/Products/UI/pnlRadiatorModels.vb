@@ -714,6 +714,10 @@ Public Class pnlRadiatorModels
         End If
     End Sub
 
+    Private Sub cmnuModels_Click(sender As Object, e As EventArgs) Handles cmnuCutModels.Click, cmnuCopyModels.Click, cmnuPasteModels.Click
+        Action(CType(sender, ToolStripItem).Name)
+    End Sub
+
     ''' <summary>
     ''' The chosen turns value goes to the active radiator as one undoable change. The dropdown is
     ''' hidden whether or not a change was made.
