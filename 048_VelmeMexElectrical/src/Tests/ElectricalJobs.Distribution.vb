@@ -230,5 +230,37 @@ Namespace Tests
                 Assert.AreEqual(a, panel.TextTESTING_CHECK_REMARKS.Text)
             End Using
         End Sub
+
+        ''' <summary>
+        ''' The material properties window of Music school's DB1 sockets circuit, sized automatically, shows its
+        ''' ratings with the sized one (16 A) active and in view.
+        ''' </summary>
+        <TestMethod()> Public Sub MaterialPropertiesShowTheSizedRatingInView()
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+            IO.File.Copy(Global.VelmeMex.Applications.Application.Current.Folders.StartupPath("sample_projects", "Music school.elecproj"), file)
+            Dim result As VelmeMex.Projects.Project.OpenProjectResult
+            Dim opened = CType(VelmeMex.Tests.TestBed.Current.OpenProject(file, result), ElectricalProject)
+            opened.Unlock()
+            IO.File.Delete(file)
+            Dim circuit = opened.PPCNode.GetSubPinakesRecursive()(0).AllCircuits.Single(Function(c) c.SingleLineNo = 2)
+            Assert.IsFalse(circuit.OvercurrentMaterial.MaterialDetailManually)
+            Dim rating As Double = 0, shown As Boolean = False
+            Using frm As New UI.frmEditMaterialProperties, timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler timer.Tick, Sub()
+                                           If Not frm.Visible Then Return
+                                           timer.Stop()
+                                           Dim grid = CType(frm.Controls.Find("GridDetails", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                                           rating = CType(grid.ActiveRow.ListObject, MaterialDetails).RatedValue
+                                           Dim view As DataGridView = grid
+                                           Dim row = view.GetRowDisplayRectangle(view.CurrentCell.RowIndex, True)
+                                           shown = row.Height > 0 AndAlso row.Bottom <= view.ClientSize.Height
+                                           frm.Close()
+                                       End Sub
+                timer.Start()
+                frm.ShowDialog(circuit.OvercurrentMaterial, opened.ElectricalSettings)
+            End Using
+            Assert.AreEqual(16.0, rating)
+            Assert.IsTrue(shown)
+        End Sub
     End Class
 End Namespace
