@@ -244,7 +244,7 @@ Namespace Tests
             IO.File.Delete(file)
             Dim circuit = opened.PPCNode.GetSubPinakesRecursive()(0).AllCircuits.Single(Function(c) c.SingleLineNo = 2)
             Assert.IsFalse(circuit.OvercurrentMaterial.MaterialDetailManually)
-            Dim rating As Double = 0, shown As Boolean = False
+            Dim rating As Double = 0, shown As Boolean = False, caption As String = Nothing
             Using frm As New UI.frmEditMaterialProperties, timer As New System.Windows.Forms.Timer With {.Interval = 100}
                 AddHandler timer.Tick, Sub()
                                            If Not frm.Visible Then Return
@@ -254,6 +254,7 @@ Namespace Tests
                                            Dim view As DataGridView = grid
                                            Dim row = view.GetRowDisplayRectangle(view.CurrentCell.RowIndex, True)
                                            shown = row.Height > 0 AndAlso row.Bottom <= view.ClientSize.Height
+                                           caption = grid.DisplayLayout.Bands(0).Columns("RatedValue").Header.Caption
                                            frm.Close()
                                        End Sub
                 timer.Start()
@@ -261,6 +262,7 @@ Namespace Tests
             End Using
             Assert.AreEqual(16.0, rating)
             Assert.IsTrue(shown)
+            StringAssert.StartsWith(caption, "Rating")
         End Sub
     End Class
 End Namespace
