@@ -328,6 +328,34 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlLibProducts_PastedFamily_PastedModelsShowInItsGrid()
+        ' A shipped family pasted into a user's manufacturer ("Paste models table") shows the models pasted into it at once.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "") With {.Dock = DockStyle.Fill}, f As New Form With {.ClientSize = New Size(1200, 800)}
+            f.Controls.Add(pnl) : f.Show()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            pnl.Action("CopyModelsTable")
+            pnl.MyTree.SelectedNode = pnl.MyTree.Nodes(0).Nodes("L:" & CInt(VelmeMex.Libraries.LibraryType.User))
+            Try
+                pnl.Action("cmnuNewManufacturer")
+                pnl.Action("PasteModelsTable")
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).Single(Function(n) TypeOf n.Tag Is ModelTable AndAlso CType(n.Tag, ModelTable).Name.StartsWith("Copy of "))
+                Dim table = CType(pnl.MyTree.SelectedNode.Tag, ModelTable)
+                Dim grid = CType(pnl.Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                grid.ActiveCell = grid.Rows(0).Cells("Name")
+                grid.ContextMenuStrip.Items(1).PerformClick()
+                grid.ContextMenuStrip.Items(2).PerformClick()
+                Assert.AreEqual(table.Models.Count, grid.Rows.Count)
+            Finally
+                For Each c In Enumerable.Reverse(cmds)
+                    If c.Executed Then c.Unexecute()
+                Next
+            End Try
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

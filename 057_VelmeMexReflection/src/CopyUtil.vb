@@ -15,8 +15,8 @@ Public Module CopyUtil
 
     ''' <summary>
     ''' A deep copy of obj. Nothing gives Nothing. Objects shared inside obj stay shared inside the
-    ''' copy (each is copied once). Event handlers are not carried over. Images, fonts, types,
-    ''' controls and other framework objects are shared, not copied.
+    ''' copy (each is copied once). Event handlers go over only where their listener is copied too, to
+    ''' that copy. Images, fonts, types, controls and other framework objects are shared, not copied.
     ''' </summary>
     <Extension>
     Public Function GetCopy(Of T)(obj As T) As T
@@ -132,7 +132,8 @@ Public Module CopyUtil
             For Each f In t.GetFields(FieldFlags)
                 Dim v = f.GetValue(value)
                 If v IsNot Nothing AndAlso GetType([Delegate]).IsAssignableFrom(f.FieldType) Then
-                    ' Event handlers belong to the original's listeners.
+                    ' Event handlers belong to the original's listeners; LinkReferences gives the copy those whose listener is copied too.
+                    copies(Tuple.Create(copy, f)) = v
                     v = Nothing
                 Else
                     v = CopyValue(v, copies)
@@ -148,7 +149,8 @@ Public Module CopyUtil
 
     ''' <summary>
     ''' Points each copied ObjectReference at the copy of its object, or at the object itself when
-    ''' that was not copied.
+    ''' that was not copied, and gives each copied event the handlers of its listeners that were copied
+    ''' (a list's own handler, a table's on its models list), bound to their copies.
     ''' </summary>
     Private Sub LinkReferences(copies As Dictionary(Of Object, Object))
         For Each entry In copies.Where(Function(c) TypeOf c.Key Is DataTypes.ObjectReference).ToList
@@ -156,6 +158,11 @@ Public Module CopyUtil
             Dim copied As Object = Nothing
             If target IsNot Nothing AndAlso copies.TryGetValue(target, copied) Then target = DirectCast(copied, DataTypes.ISerializable)
             DirectCast(entry.Value, DataTypes.ObjectReference).Obj = target
+        Next
+        For Each entry In copies.Where(Function(c) TypeOf c.Key Is Tuple(Of Object, FieldInfo)).ToList
+            Dim handlers = DirectCast(entry.Value, [Delegate]).GetInvocationList.Where(Function(d) d.Target IsNot Nothing AndAlso copies.ContainsKey(d.Target))
+            Dim field = DirectCast(entry.Key, Tuple(Of Object, FieldInfo))
+            field.Item2.SetValue(field.Item1, [Delegate].Combine(handlers.Select(Function(d) [Delegate].CreateDelegate(d.GetType, copies(d.Target), d.Method)).ToArray))
         Next
     End Sub
 
