@@ -328,6 +328,35 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ModelsSelectedWithShiftDown_CopiedFromTheirMenu()
+        ' Shift+Down from a selected radiator model selects the next one too, and a right-click on it keeps both selected:
+        ' Copy and Paste of the menu add both as "Copy of" models in one command.
+        Dim project As New VelmeMex.Heating.HeatingProject("CopyTwoModels", "")
+        Using frm As New Form With {.ClientSize = New Size(1000, 800)}, pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project) With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(pnl)
+            frm.Show()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            Dim table = project.GetProductTables(Categories.Radiators).First(Function(t) t.Models.Count > 2)
+            tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) n.Tag Is table)
+            Dim grid = CType(CType(pnl.Controls.Find("splitTableData", True)(0), SplitContainer).Panel1.Controls(0).Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim count = table.Models.Count, names = {0, 1}.Select(Function(i) "Copy of " & CType(grid.Rows(i).ListObject, Model).Name).ToList
+            grid.ActiveRow = grid.Rows(0)
+            grid.Rows(0).Selected = True
+            Dim view As DataGridView = grid
+            GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, {New KeyEventArgs(Keys.Shift Or Keys.Down)})
+            Dim cell = view.GetCellDisplayRectangle(view.Columns("Name").Index, view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is grid.Rows(1)).Index, True)
+            GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, {New MouseEventArgs(MouseButtons.Right, 1, cell.X + 5, cell.Y + 5, 0)})
+            grid.ContextMenuStrip.Items(1).PerformClick()
+            grid.ContextMenuStrip.Items(2).PerformClick()
+            CollectionAssert.AreEqual(names, table.Models.Skip(count).Select(Function(m) m.Name).ToList)
+            cmds.Single.Unexecute()
+            Assert.AreEqual(count, table.Models.Count)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

@@ -262,5 +262,31 @@ Namespace Tests
             Assert.AreEqual(16.0, rating)
             Assert.IsTrue(shown)
         End Sub
+
+        ''' <summary>
+        ''' The material properties window sized automatically shows its ratings without the row selectors it turns on only
+        ''' while it selects the sized rating.
+        ''' </summary>
+        <TestMethod()> Public Sub MaterialPropertiesSizedAutomaticallyShowNoRowSelectors()
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "ElectricalJobs_" & Guid.NewGuid.ToString("N") & ".elecproj")
+            IO.File.Copy(Global.VelmeMex.Applications.Application.Current.Folders.StartupPath("sample_projects", "Music school.elecproj"), file)
+            Dim result As VelmeMex.Projects.Project.OpenProjectResult
+            Dim opened = CType(VelmeMex.Tests.TestBed.Current.OpenProject(file, result), ElectricalProject)
+            opened.Unlock()
+            IO.File.Delete(file)
+            Dim circuit = opened.PPCNode.GetSubPinakesRecursive()(0).AllCircuits.Single(Function(c) c.SingleLineNo = 2)
+            Dim selectors As Boolean = True
+            Using frm As New UI.frmEditMaterialProperties, timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler timer.Tick, Sub()
+                                           If Not frm.Visible Then Return
+                                           timer.Stop()
+                                           selectors = CType(CType(frm.Controls.Find("GridDetails", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid), DataGridView).RowHeadersVisible
+                                           frm.Close()
+                                       End Sub
+                timer.Start()
+                frm.ShowDialog(circuit.OvercurrentMaterial, opened.ElectricalSettings)
+            End Using
+            Assert.IsFalse(selectors)
+        End Sub
     End Class
 End Namespace
