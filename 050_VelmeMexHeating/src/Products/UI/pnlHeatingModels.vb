@@ -550,6 +550,9 @@ Public Class pnlHeatingModels
         End If
     End Sub
 
+    ''' <summary>
+    ''' The models menu items run the command of their own name (see Action).
+    ''' </summary>
     Private Sub cmnuModels_Click(sender As Object, e As EventArgs) Handles cmnuCutModels.Click, cmnuCopyModels.Click, cmnuPasteModels.Click
         Action(CType(sender, ToolStripItem).Name)
     End Sub
