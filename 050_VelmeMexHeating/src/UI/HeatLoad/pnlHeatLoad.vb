@@ -210,7 +210,7 @@ Partial Public Class pnlHeatLoad
             Case "addsurface", "deletesurface", "addthermalbridge", "deletethermalbridge", "afterundo", "afterredo"
                 If _pnlRoom Is Nothing OrElse Not _pnlRoom.Visible Then Return False
                 Dim handled = _pnlRoom.Action(cmd, arg)
-                UpdateTreeLoads()
+                Action("Recalculate")
                 Return handled
             Case Else
                 Return False
@@ -226,7 +226,7 @@ Partial Public Class pnlHeatLoad
 #Region "Room panel events"
     Private Sub _pnlRoom_DataChanged(cmd As Command, sender As Object) Handles _pnlRoom.DataChanged
         RaiseEvent DataChanged(cmd, sender)
-        UpdateTreeLoads()
+        Action("Recalculate")
     End Sub
 
     Private Sub _pnlRoom_SurfacesSelectionChanged(selected As IEnumerable(Of Surface)) Handles _pnlRoom.SurfacesSelectionChanged
