@@ -328,6 +328,34 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_CutModelPastedAfterUndoOrTwice_NoModelHeldTwice()
+        ' A radiator model cut, undone and pasted comes in as a copy; cut again, it moves with its first paste and a second
+        ' paste adds nothing: no guid is held twice, so the project reopens.
+        Dim project As New VelmeMex.Heating.HeatingProject("CutModel", "")
+        Using frm As New Form With {.ClientSize = New Size(1000, 800)}, pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project) With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(pnl)
+            frm.Show()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            Dim table = project.GetProductTables(Categories.Radiators).First(Function(t) t.Models.Count > 1)
+            tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) n.Tag Is table)
+            Dim grid = CType(CType(pnl.Controls.Find("splitTableData", True)(0), SplitContainer).Panel1.Controls(0).Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim count = table.Models.Count
+            grid.ActiveCell = grid.Rows(1).Cells("Name")
+            grid.ContextMenuStrip.Items(0).PerformClick()
+            cmds.Last.Unexecute()
+            grid.ContextMenuStrip.Items(2).PerformClick()
+            grid.ActiveCell = grid.Rows(1).Cells("Name")
+            grid.ContextMenuStrip.Items(0).PerformClick()
+            grid.ContextMenuStrip.Items(2).PerformClick()
+            grid.ContextMenuStrip.Items(2).PerformClick()
+            Assert.AreEqual(count + 1, table.Models.Count)
+            Assert.AreEqual(count + 1, table.Models.Select(Function(m) m.guid).Distinct.Count)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlLibProducts_PastedFamily_PastedModelsShowInItsGrid()
         ' A shipped family pasted into a user's manufacturer ("Paste models table") shows the models pasted into it at once.
         Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "") With {.Dock = DockStyle.Fill}, f As New Form With {.ClientSize = New Size(1200, 800)}

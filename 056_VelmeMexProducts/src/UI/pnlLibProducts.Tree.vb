@@ -454,6 +454,8 @@ Namespace UI
             Dim forceadmin As Boolean = False
             Dim models As IList(Of Model) = _clipSer.GetListOfObjectsFromClipboardData(Of Model)("Lib" & [Lib].Category.ToString() & "Models", forceadmin)
             If models Is Nothing OrElse models.Count = 0 Then Exit Sub
+            ' A cut that Undo has put back is pasted as a copy.
+            If forceadmin AndAlso models.Any(Function(m) [Lib].GetModel(m.guid) IsNot Nothing) Then forceadmin = False : models = Reflection.CopyUtil.GetCopy(models)
             Dim changes As New List(Of UndoableChange)
             For Each m As Model In models
                 If Not forceadmin Then m.Name = "Copy of " & m.Name

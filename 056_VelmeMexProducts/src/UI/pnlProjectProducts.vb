@@ -423,6 +423,8 @@ Namespace UI
             Dim forceadmin As Boolean = False
             Dim models As IList(Of Model) = _clipSer.GetListOfObjectsFromClipboardData(Of Model)(ClipboardFormat(), forceadmin)
             If models Is Nothing Then Exit Sub
+            ' A cut that Undo has put back is pasted as a copy.
+            If forceadmin AndAlso models.Any(Function(m) _project.GetProductTables(Manager.Instance.GetModelTableCategory(_currentTable)).Any(Function(t) t.GetModel(m.guid) IsNot Nothing)) Then forceadmin = False : models = Reflection.CopyUtil.GetCopy(models)
             Dim changes As New List(Of UndoableChange)
             For Each m As Model In models
                 If Not forceadmin Then m.Name = "Copy of " & m.Name
@@ -430,6 +432,7 @@ Namespace UI
             Next
             ExecuteChanges(changes, "")
             _xModels.Update()
+            If forceadmin Then Clipboard.Clear()
         End Sub
 
         Public Function HaveModelsForPaste() As Boolean Implements IProductsContainer.HaveModelsForPaste
