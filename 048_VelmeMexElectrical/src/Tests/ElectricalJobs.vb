@@ -312,6 +312,26 @@ Namespace Tests
             Assert.AreSame(grid.Rows(0).ChildBands(0).Rows(0), grid.ActiveCell.Row)
         End Sub
 
+        ''' <summary>Two circuits copied from a board and pasted onto its busbar come in as one change, which undoes and redoes.</summary>
+        <TestMethod()> Public Sub CircuitsViewPastesCopiedCircuitsAsOneUndoableChange()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            circuits.Action("insertcircuit")
+            dist.ClipBoardCopyCircuitsCommand(False, board.MainBusbar.BusBarElements.OfType(Of Circuit).Take(2).ToList)
+            Dim count = board.MainBusbar.BusBarElements.Count
+            Dim commands As New List(Of Undo.Command)
+            AddHandler dist.DataChanged, Sub(cmd, sender) commands.Add(cmd)
+            circuits.Action("pastecircuit")
+            Assert.AreEqual(count + 2, board.MainBusbar.BusBarElements.Count)
+            commands.Single.Unexecute()
+            Assert.AreEqual(count, board.MainBusbar.BusBarElements.Count)
+            commands.Single.Execute(True)
+            Assert.AreEqual(count + 2, board.MainBusbar.BusBarElements.Count)
+        End Sub
+
         <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)

@@ -220,6 +220,9 @@ Partial Public Class pnlDistribution
             End If
             'Only one undochange.Add (ActivePinakas will reload all elements)
             For Each ClipBoardCircuit In ClipBoardCircuits
+                ' The clipboard does not keep the cable's link to its circuit, and Standard reads
+                ' the cable's grouping before Initialize links them.
+                ClipBoardCircuit.Cable.Circuit = ClipBoardCircuit
                 If ClipBoardCircuit.Standard <> ParentBusBar.Standard Then
                     ' ELOT60364 and IEC60364 circuits paste into each other's busbars. Any other
                     ' mismatch cancels the whole paste with Nothing, even after earlier circuits
