@@ -199,7 +199,21 @@ namespace Infragistics.Win.UltraWinTabControl
         public DefaultableBoolean AllowTabClosing { get; set; }
         public DefaultableBoolean AllowTabMoving { get; set; }
         public Color BackColorInternal { get; set; }
-        public UIElement UIElement { get { return new UIElement { Control = this }; } }
+        /// <summary>The control's element, with one TabItemUIElement (holding its text's element) per tab shown.</summary>
+        public UIElement UIElement
+        {
+            get
+            {
+                var e = new UIElement { Control = this };
+                for (int i = 0; i < TabCount; i++)
+                {
+                    var t = new TabItemUIElement { Parent = e, TabItem = (TabPages[i] as UltraTabPageControl)?.Tab, Rect = GetTabRect(i) };
+                    t.ChildElements.Add(new TextUIElement(t, TabPages[i].Text) { Rect = t.Rect });
+                    e.ChildElements.Add(t);
+                }
+                return e;
+            }
+        }
 
         public new UltraTab SelectedTab
         {

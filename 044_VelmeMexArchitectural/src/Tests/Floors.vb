@@ -36,6 +36,31 @@ Public Class Floors
     End Sub
 
     <TestMethod()>
+    Public Sub FloorTabMenu_DeletesTheClickedFloor()
+        ' A right-click on a floor tab opens its menu for that floor, whichever is active; beside the tabs it stays shut.
+        TestBed.Current.Reset()
+        Dim frm = TestBed.Current.mainForm
+        frm.ClickRibbonTab("TabModel")
+        frm.ClickRibbonButton("AddFloor")
+        frm.ClickRibbonButton("AddFloor")
+        Dim bld = CType(TestBed.Current.project, IProjectWithBuilding).Building
+        Dim clicked = bld.Floors(1), active = bld.ActiveFloor
+        Dim strip = CType(frm.Controls.Find("tabStripFloors", True)(0), Infragistics.Win.UltraWinTabControl.UltraTabStripControl)
+        Dim r = strip.GetTabRect(2)
+        System.Windows.Forms.Cursor.Position = strip.PointToScreen(New System.Drawing.Point(r.Right + 40, r.Top + r.Height \ 2))
+        strip.ContextMenuStrip.Show(strip, strip.PointToClient(System.Windows.Forms.Cursor.Position))
+        Assert.IsFalse(strip.ContextMenuStrip.Visible)
+        r = strip.GetTabRect(1)
+        System.Windows.Forms.Cursor.Position = strip.PointToScreen(New System.Drawing.Point(r.X + r.Width \ 2, r.Top + r.Height \ 2))
+        strip.ContextMenuStrip.Show(strip, strip.PointToClient(System.Windows.Forms.Cursor.Position))
+        Assert.IsTrue(strip.ContextMenuStrip.Visible)
+        strip.ContextMenuStrip.Items("RemoveFloor").PerformClick()
+        Assert.AreEqual(2, bld.Floors.Count)
+        Assert.IsFalse(bld.Floors.Contains(clicked))
+        Assert.IsTrue(bld.Floors.Contains(active))
+    End Sub
+
+    <TestMethod()>
     Public Sub NewFloorName()
         VelmeMex.Tests.Abbreviations.Reset()
         VelmeMex.Tests.Abbreviations.frm.ClickBuildingModelRibbonTab()
