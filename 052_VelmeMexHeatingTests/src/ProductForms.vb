@@ -107,6 +107,44 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlAirDiffuserModel_TechnicalDataEdit_OneUndoableChange()
+        ' A sound power level typed in the model specific data of a user's air diffuser reaches the library as one undoable change.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.AirDiffusers}, "") With {.Dock = DockStyle.Fill}, f As New Form With {.ClientSize = New Size(1200, 800)}
+            f.Controls.Add(pnl) : f.Show()
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) cmds.Add(c)
+            pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            pnl.Action("CopyModelsTable")
+            pnl.MyTree.SelectedNode = pnl.MyTree.Nodes(0).Nodes("L:" & CInt(VelmeMex.Libraries.LibraryType.User))
+            Try
+                pnl.Action("cmnuNewManufacturer")
+                pnl.Action("PasteModelsTable")
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).Single(Function(n) TypeOf n.Tag Is ModelTable AndAlso CType(n.Tag, ModelTable).Name.StartsWith("Copy of "))
+                pnl.CurrentModel = CType(pnl.MyTree.SelectedNode.Tag, ModelTable).Models.First
+                Dim diffuserPanel = ControlTester.GetAllChildControlsFlattened(pnl).OfType(Of VelmeMex.Heating.Products.UI.pnlAirDiffuserModelSpecific).Single
+                Dim grid = ControlTester.GetAllChildControlsFlattened(diffuserPanel).OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).First(Function(g) g.Name = "GridTechnicalData")
+                Dim data = CType(grid.Rows(1).ListObject, VelmeMex.Heating.Products.Util.AirDiffuserTechnicalDataRow)
+                Dim lwa = data.LWA
+                Dim before = cmds.Count
+                Dim view As DataGridView = grid
+                view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is grid.Rows(1)).Cells("LWA")
+                Assert.IsTrue(view.BeginEdit(True))
+                view.EditingControl.Text = CStr(lwa + 1)
+                view.EndEdit()
+                System.Windows.Forms.Application.DoEvents()
+                Assert.AreEqual(lwa + 1, data.LWA)
+                Assert.AreEqual(before + 1, cmds.Count)
+                cmds.Last.Unexecute()
+                Assert.AreEqual(lwa, data.LWA)
+            Finally
+                For Each c In Enumerable.Reverse(cmds)
+                    If c.Executed Then c.Unexecute()
+                Next
+            End Try
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlLibProducts_FavoriteOfShippedFamily_SavedInUserLibrary()
         ' Each category shows the user's library beside the shipped one; a shipped family added to the favourites shows in
         ' the favourites grid and is written to the user's library file.

@@ -66,10 +66,10 @@ Public Class Grids
     SingleRow
     ViewSelect
     Grid
-    NameDescription
-    SingleEdit
-    EditEnabled
-    Configuration
+    NameDescription = Selecter
+    SingleEdit = Grid + 2
+    EditEnabled = Editor
+    Configuration = SingleEdit + 2
     Management
     Regular
     RegularOrSelect
@@ -77,9 +77,9 @@ Public Class Grids
     adding
     AllowSaveLayout
     DefaultLayoutMode
-    EditableGridStandardBehavior
-    ' Editor is EditOnly and DataManipulator FullControl; Edit, Editable, Slave, ReadWrite and EditWithInsertAndDelete are the Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
-    ' a slave, edit-only or full-control grid's owner takes its edits from XGrid's ChangedData (the circuits grid, the product families' models grids, the loads settings grid).
+    EditableGridStandardBehavior = DataManipulator
+    ' Editor is EditOnly and DataManipulator FullControl; Edit, Editable, Slave, ReadWrite, EditWithInsertAndDelete and, aliased where they stand (the members after them keep their numbers), NameDescription, EditEnabled and EditableGridStandardBehavior are the Selecter, Editor and DataManipulator modes, to which XGrid joins its edit handlers (range check, undo);
+    ' a slave, edit-only or full-control grid's owner takes its edits from XGrid's ChangedData (the circuits grid, the product families' models grids, the loads settings grid, the absorbed-power grid, an air diffuser's model grids, the descriptions grid, whose owner makes it editable where AllowEdit).
     Editor = EditOnly
     DataManipulator = FullControl
     [Edit] = Editor

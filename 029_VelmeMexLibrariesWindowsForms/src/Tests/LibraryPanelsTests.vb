@@ -117,6 +117,39 @@ Public Class LibraryPanelsTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A description's text typed in the descriptions grid is one undoable change; the grid of the
+    ''' browsing panel (AllowEdit False) stays read-only.
+    ''' </summary>
+    <TestMethod, Timeout(120000)>
+    Public Sub DescriptionTextEditIsOneUndoableChange()
+        Using host As New Form With {.Width = 900, .Height = 500}, browse As New Form With {.Width = 900, .Height = 500}
+            Dim pnl As New pnlDescriptions(VelmeMex.Libraries.Descriptions.HeatingCategories) With {.Dock = DockStyle.Fill}
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c, sender) cmds.Add(c)
+            host.Controls.Add(pnl)
+            host.Show()
+            Dim view As DataGridView = CType(pnl.Controls.Find("GridDescriptions", True).Single(), UltraGrid)
+            Dim description = CType(CType(view.Rows(0).Tag, UltraGridRow).ListObject, VelmeMex.Libraries.Description)
+            Dim text = description.Text
+            view.CurrentCell = view.Rows(0).Cells("Text")
+            Assert.IsTrue(view.BeginEdit(True))
+            view.EditingControl.Text = "Edited description"
+            view.EndEdit()
+            System.Windows.Forms.Application.DoEvents()
+            Assert.AreEqual("Edited description", description.Text)
+            cmds.Single().Unexecute()
+            Assert.AreEqual(text, description.Text)
+
+            Dim readOnlyPanel As New pnlDescriptions(VelmeMex.Libraries.Descriptions.HeatingCategories, False) With {.Dock = DockStyle.Fill}
+            browse.Controls.Add(readOnlyPanel)
+            browse.Show()
+            view = CType(readOnlyPanel.Controls.Find("GridDescriptions", True).Single(), UltraGrid)
+            view.CurrentCell = view.Rows(0).Cells("Text")
+            Assert.IsFalse(view.BeginEdit(True))
+        End Using
+    End Sub
+
 End Class
 
 End Namespace

@@ -361,6 +361,39 @@ Namespace Tests
             Assert.AreEqual(edited, board.kWInstalled, 0.0001)
         End Sub
 
+        ''' <summary>A ks typed in Normal power's load groups grid is one undo step that marks the project changed; Ctrl+Z gives the old ks back, and the group's absorbed kW with it.</summary>
+        <TestMethod()> Public Sub AbsorbedPowerEditIsOneUndoableChange()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim group = project.AbsorbedPower.GetCriticalities(LoadCriticality.LoadCriticalities.Normal_Loads)(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+            board.MainBusbar.BusBarElements.Add(circuit)
+            circuit.Load.Criticality = group
+            circuit.Load.kW = 2
+            Try
+                dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(dist.MyTree, LoadCriticality.LoadCriticalities.Normal_Loads)
+                Dim main = VelmeMex.Tests.TestBed.Current.mainForm
+                main.Dirty = False
+                Dim steps = main.NumberOfUndoableActions
+                Dim ks = group.Simultaneity, kW = group.AbsorbedKW
+                Dim view As DataGridView = CType(CType(dist.ActiveInterface, UI.pnlAbsorbedPower).Controls.Find("GridLoadKinds", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) TypeOf r.Tag Is Infragistics.Win.UltraWinGrid.UltraGridRow AndAlso CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject Is group).Cells("Simultaneity")
+                Assert.IsTrue(view.BeginEdit(True))
+                view.EditingControl.Text = "0.5"
+                view.EndEdit()
+                Application.DoEvents()
+                Assert.AreEqual(steps + 1, main.NumberOfUndoableActions)
+                Assert.IsTrue(main.Dirty)
+                Assert.AreEqual(kW * 0.5 / ks, group.AbsorbedKW, 0.0001)
+                VelmeMex.Tests.Abbreviations.PressUndoKey()
+                Assert.AreEqual(ks, group.Simultaneity, 0.0001)
+                Assert.AreEqual(kW, group.AbsorbedKW, 0.0001)
+            Finally
+                board.MainBusbar.BusBarElements.Remove(circuit)
+            End Try
+        End Sub
+
         ''' <summary>A circuit's power cell whose editor is left as it opened records no undo step and leaves the project unchanged.</summary>
         <TestMethod()> Public Sub CircuitsViewEditorLeftUnchangedRecordsNothing()
             Dim board As Pinakas = Nothing

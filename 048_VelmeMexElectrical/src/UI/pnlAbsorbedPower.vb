@@ -288,6 +288,9 @@ Public Class pnlAbsorbedPower
                 Else
                     MessageBox.Show(_xControls.GetString("PDFFailedMsg"), _xControls.GetString("PDFFailedTitle"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
+            Case "afterundo", "afterredo"
+                ' An undone or redone ks or cosφ: the groups' absorbed kW and kVA and the totals are worked out again.
+                UpdateControls()
         End Select
         EnableDisableTools()
         Return True
