@@ -385,6 +385,28 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ModelsGridUpFromItsLastRow_KeepsTheActiveRowInView()
+        ' Down to the last radiator model, then Up past the rows shown from there: the active model scrolls into view at the top.
+        Dim project As New VelmeMex.Heating.HeatingProject("UpFromTheLastModel", "")
+        Using frm As New Form With {.ClientSize = New Size(1000, 500)}, pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project) With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(pnl)
+            frm.Show()
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            tree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) n.Tag Is project.GetProductTables(Categories.Radiators).First(Function(t) t.Models.Count > 2))
+            Dim grid = CType(CType(pnl.Controls.Find("splitTableData", True)(0), SplitContainer).Panel1.Controls(0).Controls.Find("GridModels", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim view As DataGridView = grid
+            Dim press = Sub(k As Keys) GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, {New KeyEventArgs(k)})
+            grid.ActiveCell = grid.Rows(0).Cells("Name")
+            For i = 1 To grid.Rows.Count - 1 : press(Keys.Down) : Next
+            Dim shown = view.DisplayedRowCount(False)
+            Assert.IsTrue(shown < grid.Rows.Count - 2)
+            For i = 0 To shown : press(Keys.Up) : Next
+            Assert.AreEqual(grid.Rows.Count - 2 - shown, grid.ActiveRow.Index)
+            Assert.AreEqual(grid.ActiveRow.Index, view.HitTest(view.RowHeadersWidth \ 2, view.ColumnHeadersHeight + 2).RowIndex)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

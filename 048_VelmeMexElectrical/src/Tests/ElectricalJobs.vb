@@ -312,6 +312,24 @@ Namespace Tests
             Assert.AreSame(grid.Rows(0).ChildBands(0).Rows(0), grid.ActiveCell.Row)
         End Sub
 
+        ''' <summary>A key after a press on a circuit's row selector, with no cell active (as after a view switch), goes on from that circuit, not from the first row.</summary>
+        <TestMethod()> Public Sub CircuitsViewKeyAfterARowSelectorPressStaysOnThatCircuit()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            grid.ActiveCell = Nothing
+            Dim row = grid.Rows(0).ChildBands(0).Rows(0)
+            Dim view As DataGridView = grid
+            Dim selector = view.GetCellDisplayRectangle(-1, view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is row).Index, False)
+            GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, selector.X + selector.Width \ 2, selector.Y + selector.Height \ 2, 0)})
+            GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(Keys.Delete)})
+            Assert.AreSame(row, grid.ActiveRow)
+        End Sub
+
         <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
