@@ -342,9 +342,10 @@ Namespace Tests
             Application.DoEvents()
             Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
             grid.ActiveCell = Nothing
-            Dim row = grid.Rows(0).ChildBands(0).Rows(0)
             Dim view As DataGridView = grid
-            Dim selector = view.GetCellDisplayRectangle(-1, view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is row).Index, False)
+            Dim shown = view.Rows.Cast(Of DataGridViewRow).Last(Function(r) view.GetRowDisplayRectangle(r.Index, True).Height = r.Height)
+            Dim row = CType(shown.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow)
+            Dim selector = view.GetCellDisplayRectangle(-1, shown.Index, False)
             GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, selector.X + selector.Width \ 2, selector.Y + selector.Height \ 2, 0)})
             GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(Keys.Delete)})
             Assert.AreSame(row, grid.ActiveRow)
