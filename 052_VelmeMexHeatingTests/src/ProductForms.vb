@@ -385,6 +385,39 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub RadiatorTypeDialog_OpensOnItsModel_TakesTheClickedModel_OneUndoableChange()
+        ' Building model → a radiator sized by user → Type "…": the Select Family and Model dialog opens on the radiator's own
+        ' model, and the model then clicked in its grid is the radiator's after OK, in one command that Undo takes back.
+        VelmeMex.Heating.Tests.Abbreviations.TestInitialize()
+        Dim rad = VelmeMex.Heating.Tests.Abbreviations.AddRadiator(1, 1)
+        rad.ModelSizing = VelmeMex.Piping.Elements.Sizing.ByUser
+        Dim own = rad.ModelTable.Models(4), picked = rad.ModelTable.Models(18)
+        rad.Model = own
+        Architectural.Tests.Abbreviations.ClickArrowTool()
+        VelmeMex.Heating.Tests.Abbreviations.bld.ActiveFloor.SetSelected(New List(Of Architectural.Elements.Element) From {rad}, Architectural.Elements.SelectionModifier.ReplaceCurrentSelection, True)
+        Dim undoable = VelmeMex.Heating.Tests.Abbreviations.frm.NumberOfUndoableActions, openedOn As Object = Nothing
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       Dim dlg = System.Windows.Forms.Application.OpenForms.OfType(Of frmSelectProjectProducts).FirstOrDefault
+                                       If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                       timer.Stop()
+                                       Dim view As DataGridView = dlg.Controls.Find("GridModels", True).OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).First(Function(g) g.Visible)
+                                       openedOn = CType(view.CurrentRow.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject
+                                       ' The user clicks the picked model's name, then OK.
+                                       view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.Tag, Infragistics.Win.UltraWinGrid.UltraGridRow).ListObject Is picked).Cells("Name")
+                                       CType(dlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                   End Sub
+            timer.Start()
+            VelmeMex.Heating.Tests.Abbreviations.pnl.Editor2dSimulatePropertyGridButtonClick("UNBOUND_ModelTable")
+        End Using
+        Assert.AreSame(own, openedOn)
+        Assert.AreSame(picked, rad.Model)
+        Assert.AreEqual(undoable + 1, VelmeMex.Heating.Tests.Abbreviations.frm.NumberOfUndoableActions)
+        VelmeMex.Tests.Abbreviations.PressUndoKey()
+        Assert.AreSame(own, rad.Model)
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlUFHPlateGeometry()
         Dim pnl As New VelmeMex.Heating.Products.UI.pnlUFHPlateSpecificForDeveloper(New VelmeMex.Units(), Application.Current.Language)
     End Sub

@@ -220,12 +220,13 @@ Namespace Elements
                 Return _ModelTable.Obj
             End Get
             Set(value As ModelTable)
-                ' A table change always replaces the model with the table's first model, or with
-                ' Nothing when the table is missing or empty.
+                ' A table change replaces the model with the table's first model, or with Nothing
+                ' when the table is missing or empty; a model of the table is kept (an Undo sets
+                ' the table back after the model).
                 _ModelTable.Obj = value
                 If value Is Nothing OrElse value.Models.Count = 0 Then
                     _Model.Obj = Nothing
-                Else
+                ElseIf Not value.Models.Contains(_Model.Obj) Then
                     _Model.Obj = value.Models(0)
                 End If
             End Set

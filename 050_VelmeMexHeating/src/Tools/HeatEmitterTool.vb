@@ -1158,8 +1158,8 @@ Namespace Tools
 					Dim firstElement As HeatEmitter = selection.Item(0)
 					' The dialog starts from the first element's model, and the chosen table is
 					' applied to every selected element. Radiators go through
-					' GetRadiatorTableChanges. Other emitters get the table, plus the chosen model
-					' when sized manually.
+					' GetRadiatorTableChanges, other emitters get the table, and each gets the
+					' chosen model when sized manually.
 					Dim model As Model = SelectModel(firstElement)
 					If model IsNot Nothing Then
 						For Each rad As HeatEmitter In selection
@@ -1167,9 +1167,9 @@ Namespace Tools
 								changes.AddRange(GetRadiatorTableChanges(CType(rad, Radiator), model.Table, False))
 							Else
 								changes.Add(New UndoableChange(rad, "ModelTable", model.Table, rad.ProductTable, Nothing))
-								If rad.ModelSizing = Piping.Elements.Sizing.ByUser Then
-									changes.Add(New UndoableChange(rad, "Model", model, rad.ProductModel, Nothing))
-								End If
+							End If
+							If rad.ModelSizing = Piping.Elements.Sizing.ByUser Then
+								changes.Add(New UndoableChange(rad, "Model", model, rad.ProductModel, Nothing))
 							End If
 								      
 							pg.Properties("UNBOUND_ModelTable").UnboundValue = model.Table.Name
