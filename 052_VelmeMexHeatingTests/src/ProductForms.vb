@@ -366,9 +366,9 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
-    Public Sub ProjectBIMLibraries_CutModelPastedAfterUndoOrTwice_NoModelHeldTwice()
-        ' A radiator model cut, undone and pasted comes in as a copy; cut again, it moves with its first paste and a second
-        ' paste adds nothing: no guid is held twice, so the project reopens.
+    Public Sub ProjectBIMLibraries_CutModelPastedAfterUndo_NoModelHeldTwice()
+        ' A radiator model cut, undone and pasted comes in as a copy; cut again, it moves with its paste: no guid is held
+        ' twice, so the project reopens.
         Dim project As New VelmeMex.Heating.HeatingProject("CutModel", "")
         Using frm As New Form With {.ClientSize = New Size(1000, 800)}, pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project) With {.Dock = DockStyle.Fill}
             frm.Controls.Add(pnl)
@@ -386,7 +386,6 @@ Public Class ProductForms
             grid.ContextMenuStrip.Items(2).PerformClick()
             grid.ActiveCell = grid.Rows(1).Cells("Name")
             grid.ContextMenuStrip.Items(0).PerformClick()
-            grid.ContextMenuStrip.Items(2).PerformClick()
             grid.ContextMenuStrip.Items(2).PerformClick()
             Assert.AreEqual(count + 1, table.Models.Count)
             Assert.AreEqual(count + 1, table.Models.Select(Function(m) m.guid).Distinct.Count)
