@@ -90,6 +90,18 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlRadiatorModel_SketchInMetres()
+        ' A radiator picked in the library's models grid is sketched at its size in metres (22/300/1200: 0.3 m high, with its port arrows under 1 m), not its mm taken as metres.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.Radiators}, "")
+            pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            pnl.CurrentModel = CType(pnl.MyTree.SelectedNode.Tag, ModelTable).Models.First(Function(m) m.Name = "22/300/1200")
+            Dim vd = CType(pnl.Controls.Find("vd", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
+            Dim box = vd.ActiveDocument.Model.Entities.GetBoundingBox
+            Assert.IsTrue(box.Thickness < 1, box.Thickness.ToString)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlAirDiffuserModel_TechnicalData()
         ' The air diffusers' model tab is handed its table with the model, and lists the model's technical data under headings in words.
         Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.AirDiffusers}, "")

@@ -166,7 +166,9 @@ namespace VectorDraw.Professional.Constants
     }
     public enum VdConstLayer
     {
-        NormalLt = 0,
+        // The products' 3-D previews pass NormalLt as their length unit and build in metres
+        // (RadiatorModel's body is Length / 1000): Units.Length.meter (801), not mm taken as m.
+        NormalLt = 801,
         Locked = 1,
         Frozen = 2,
     }
