@@ -150,6 +150,32 @@ Public Class LibraryPanelsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A description just added is edited where it stands (a click on the new row's current cell
+    ''' opens its editor, as BeginEdit here): the typed text is taken as one undoable change.
+    ''' </summary>
+    <TestMethod, Timeout(120000)>
+    Public Sub AddedDescriptionTextEditIsTaken()
+        Using host As New Form With {.Width = 900, .Height = 500}
+            Dim pnl As New pnlDescriptions(VelmeMex.Libraries.Descriptions.HeatingCategories) With {.Dock = DockStyle.Fill}
+            host.Controls.Add(pnl)
+            host.Show()
+            pnl.Action("AddDescription")
+            Dim cmds As New List(Of VelmeMex.Undo.Command)
+            AddHandler pnl.DataChanged, Sub(c, sender) cmds.Add(c)
+            Dim view As DataGridView = CType(pnl.Controls.Find("GridDescriptions", True).Single(), UltraGrid)
+            Dim description = CType(CType(view.CurrentRow.Tag, UltraGridRow).ListObject, VelmeMex.Libraries.Description)
+            Dim text = description.Text
+            Assert.IsTrue(view.BeginEdit(True))
+            view.EditingControl.Text = "Side window"
+            Assert.IsTrue(view.EndEdit())
+            System.Windows.Forms.Application.DoEvents()
+            Assert.AreEqual("Side window", description.Text)
+            cmds.Single().Unexecute()
+            Assert.AreEqual(text, description.Text)
+        End Using
+    End Sub
+
 End Class
 
 End Namespace
