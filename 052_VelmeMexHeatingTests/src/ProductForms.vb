@@ -157,6 +157,20 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlAirDiffuserModel_ShippedFamily_ShowsItsModelReadOnly()
+        ' A click on a shipped family gives the model specific data a model of that family, and its grids take no edit.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.AirDiffusers}, "") With {.Dock = DockStyle.Fill}, f As New Form With {.ClientSize = New Size(1200, 800)}
+            f.Controls.Add(pnl) : f.Show()
+            pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree).First(Function(n) TypeOf n.Tag Is ModelTable)
+            Dim diffuserPanel = ControlTester.GetAllChildControlsFlattened(pnl).OfType(Of VelmeMex.Heating.Products.UI.pnlAirDiffuserModelSpecific).Single
+            Assert.AreSame(CType(pnl.MyTree.SelectedNode.Tag, ModelTable).Models.First, diffuserPanel.CurrentModel)
+            Dim view As DataGridView = ControlTester.GetAllChildControlsFlattened(diffuserPanel).OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).First(Function(g) g.Name = "GridTechnicalData")
+            view.CurrentCell = view.Rows(0).Cells("LWA")
+            Assert.IsFalse(view.BeginEdit(True))
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlLibProducts_FavoriteOfShippedFamily_SavedInUserLibrary()
         ' Each category shows the user's library beside the shipped one; a shipped family added to the favourites shows in
         ' the favourites grid and is written to the user's library file.

@@ -314,13 +314,21 @@ Namespace UI
         Private Sub UpdatePanelSpecific()
             Dim keys As New List(Of String)
             If _currentTable IsNot Nothing Then keys.AddRange(_currentTable.ModelPanelKeys)
+            ' A model of this table (its first while none is active), never the previous family's;
+            ' a table without models shows no specific tabs.
+            Dim model As Model = If(ActiveModelMainPanel.ActiveModel, _currentTable.Models.FirstOrDefault)
             ' Reading SpecificPanels makes the tabs of panels not made yet.
             Dim panels = SpecificPanels
             For Each t As Infragistics.Win.UltraWinTabControl.UltraTab In tbcProduct.Tabs
                 If t.Key Is Nothing OrElse t.Key = "" OrElse t.Key = "tabModels" Then Continue For
-                If t.TabPage.Controls.OfType(Of IModelSpecificPanel).Any Then t.Visible = keys.Contains(t.Key)
+                If t.TabPage.Controls.OfType(Of IModelSpecificPanel).Any Then t.Visible = keys.Contains(t.Key) AndAlso model IsNot Nothing
             Next
-            For Each p As IModelSpecificPanel In panels
+            If model Is Nothing Then Exit Sub
+            ' Read again, so a panel just made gets the model too; the model goes first, as some
+            ' panels update from it when given their table.
+            For Each p As IModelSpecificPanel In SpecificPanels
+                p.CurrentModel(Locked) = model
+                p.CurrentModelTable(Locked) = _currentTable
                 p.UpdateUnits(_units)
             Next
         End Sub
@@ -340,10 +348,17 @@ Namespace UI
             Dim hasDrawing As Boolean = False
             If ActiveModelMainPanel IsNot Nothing Then ActiveModelMainPanel.UpdateSketch(vd, hasDrawing, _RenderMode, False, 6)
             For Each p As IModelSpecificPanel In SpecificPanels
-                p.CurrentModelTable = _currentTable
-                p.CurrentModel = model
+                p.CurrentModelTable(Locked) = _currentTable
+                p.CurrentModel(Locked) = model
                 p.Update()
             Next
+            EnableDisableTools()
+        End Sub
+
+        ''' <summary>
+        ''' The ribbon shows the tools of the tab chosen (ToolSet merges the specific panel's).
+        ''' </summary>
+        Private Sub tbcProduct_SelectedTabChanged(sender As Object, e As Infragistics.Win.UltraWinTabControl.SelectedTabChangedEventArgs) Handles tbcProduct.SelectedTabChanged
             EnableDisableTools()
         End Sub
 
