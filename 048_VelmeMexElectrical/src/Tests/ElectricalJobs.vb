@@ -351,6 +351,26 @@ Namespace Tests
             Assert.AreSame(row, grid.ActiveRow)
         End Sub
 
+        ''' <summary>Down after a press on a circuit's row selector, with another circuit's cell current, takes the selection along to the circuit below: the one the circuits' Delete deletes.</summary>
+        <TestMethod()> Public Sub CircuitsViewDownAfterARowSelectorPressMovesTheSelection()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim rows = grid.Rows(0).ChildBands(0).Rows
+            grid.ActiveCell = rows(0).Cells("Circuit.Load.kw")
+            Dim view As DataGridView = grid
+            Dim selector = view.GetCellDisplayRectangle(-1, view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is rows(1)).Index, False)
+            GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, selector.X + selector.Width \ 2, selector.Y + selector.Height \ 2, 0)})
+            GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(Keys.Down)})
+            Assert.AreSame(rows(2), grid.ActiveRow)
+            CollectionAssert.AreEqual({rows(2)}, grid.Selected.Rows.ToArray)
+        End Sub
+
         <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
