@@ -273,7 +273,11 @@ namespace Infragistics.Win.UltraWinTabControl
                     }
                     ResumeLayout();
                 }
-                if (selected != null && selected.Visible && selected.HasPage && TabPages.Contains(selected.TabPage)) base.SelectedTab = selected.TabPage;
+                // The chosen tab's page while it is shown, else the first. Mono's TabControl, its selected page removed,
+                // keeps the index on a page it does not show, so the first is selected afresh.
+                var show = selected != null && selected.Visible && selected.HasPage && TabPages.Contains(selected.TabPage) ? selected.TabPage : TabCount > 0 ? TabPages[0] : null;
+                if (show != null && show != selected?.TabPage) base.SelectedIndex = -1;
+                if (show != null) base.SelectedTab = show;
             }
             finally { _syncing = false; }
             MoveSharedControls();
