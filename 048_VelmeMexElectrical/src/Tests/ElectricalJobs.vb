@@ -371,6 +371,33 @@ Namespace Tests
             CollectionAssert.AreEqual({rows(2)}, grid.Selected.Rows.ToArray)
         End Sub
 
+        ''' <summary>Keys go on from a circuit row made active alone: Shift+Down after a press on its row selector, with another circuit's cell active, selects it and the circuit below; Up after a paste goes to the circuit above the pasted one, not to the busbar row.</summary>
+        <TestMethod()> Public Sub CircuitsViewKeysGoOnFromARowMadeActiveAlone()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            circuits.Action("insertcircuit")
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim rows = grid.Rows(0).ChildBands(0).Rows
+            grid.ActiveCell = rows(0).Cells("Circuit.Load.kw")
+            Dim view As DataGridView = grid
+            Dim selector = view.GetCellDisplayRectangle(-1, view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is rows(1)).Index, False)
+            GetType(Control).GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, selector.X + selector.Width \ 2, selector.Y + selector.Height \ 2, 0)})
+            Dim press = Sub(k As Keys) GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(k)})
+            press(Keys.Down Or Keys.Shift)
+            CollectionAssert.AreEquivalent({rows(1), rows(2)}, grid.Selected.Rows.ToArray)
+            dist.ClipBoardCopyCircuitsCommand(False, New List(Of Circuit) From {CType(rows(0).ListObject, UI.CircuitRow).Circuit})
+            circuits.Action("pastecircuit")
+            Application.DoEvents()
+            Dim pasted = grid.ActiveRow
+            press(Keys.Up)
+            Assert.AreSame(grid.Rows(0).ChildBands(0).Rows(pasted.Index - 1), grid.ActiveRow)
+        End Sub
+
         <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
