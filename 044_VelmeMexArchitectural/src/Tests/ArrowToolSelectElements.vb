@@ -53,5 +53,30 @@ Namespace Tests
 
     End Sub
 
+    <TestMethod()>
+    Public Sub ClickOnAFloor_PicksThatFloorsWall_NotTheOneAboveIt()
+      ClickWallTool()
+      Click(0, 0)
+      Click(1, 0)
+      Click(10, 0)
+      ClickFinishContextMenuItem()
+      Dim groundWall = CType(bld.Elements.Last, Wall)
+      Dim ground = bld.ActiveFloor
+
+      ' The same wall on the floor above reaches higher, so it would win a tie between floors.
+      AddFloor()
+      ClickWallTool()
+      Click(0, 0)
+      Click(1, 0)
+      Click(10, 0)
+      ClickFinishContextMenuItem()
+      Assert.AreNotEqual(groundWall, bld.Elements.Last)
+
+      SelectFloor(ground)
+      ClickTool("Arrow")
+      Click(groundWall.GrossPolyline.Center, Keys.None)
+      Assert.AreEqual(groundWall, SelectedElement)
+    End Sub
+
   End Class
 End Namespace

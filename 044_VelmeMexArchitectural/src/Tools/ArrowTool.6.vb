@@ -283,11 +283,9 @@ Partial Public Class ArrowTool
     ''' Get elements that contain point p
     ''' </summary>
     Friend Shared Function GetElementsFromPoint(document As vdDocument, building As Building, p As Geometry.Point) As List(Of Element)
-        ' Every element and room of the building is tested here, not only those on the active
-        ' floor.
-        Dim es = (From e In building.Elements Where e.IsPointInside(p)).ToList
+        Dim es = (From e In building.Elements Where IsSelectableElementAt(building, p, document, e)).ToList
 
-        Dim rs = (From r In building.Rooms Where r.IsPointInside(p)).ToList
+        Dim rs = (From r In building.Rooms Where IsSelectableRoomAt(building, p, r)).ToList
         es.AddRange(rs)
         ' Candidates are ordered by SelectionPriority, highest first, and ties go to the element
         ' whose height span reaches higher. Callers take index 0 as the top-most element, so
