@@ -50,6 +50,19 @@ Namespace Tests
             Assert.IsTrue(legend.IsPointInside(New Point(20.2, 20.05, 0), 0))
         End Sub
 
+        ''' <summary>The library's "Data outlet RJ45" (in every sample but the solar parks) clicked with the arrow tool is selected and shows its tool's toolset, the data tool's, which offers it (no tool answered for its group and the click threw).</summary>
+        <TestMethod()> Public Sub DataOutletClickedWithTheArrowShowsItsToolset()
+            Dim rj45 = Symbols.SharedLib.SymbolGroups.SelectMany(Function(g) g.Symbols).Single(Function(x) x.NameEnglish = "Data outlet RJ45")
+            Dim s As New eSymbol(New Point(11, 2, 0), rj45.BlockName) With {.Floor = PlanProject.Building.ActiveFloor, .LibSymbol = rj45}
+            Sketches.Sketcher.GetSymbolSketch(New VelmeMex.Drawings.Document().vdDoc, s, False, 0, Architectural.Sketches.Sketcher2D.SketchType.Normal)
+            PlanProject.Building.Elements.Add(s)
+            Dim tool = ClickToolAt("ArrowTool", New Point(11, 2, 0))
+            CollectionAssert.Contains(PlanProject.Building.ActiveFloor.Selection, s)
+            Dim cb = CType(tool.Toolset.GetTool("ElectricalSymbol"), Combobox)
+            Assert.AreSame(rj45, cb.Value)
+            CollectionAssert.Contains(cb.Items.Select(Function(i) i.Value).ToList, rj45)
+        End Sub
+
         <TestMethod()> Public Sub PlacedSocketTakesTheLibraryPower()
             ClickToolAt("SocketsTool", New Point(1, 1, 0))
             Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
