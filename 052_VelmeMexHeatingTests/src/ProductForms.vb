@@ -188,6 +188,22 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub pnlLibProducts_FamilyHidingTheChosenTab_TreeKeepsTheKeyboard()
+        ' A family click in the tree that changes the page shown leaves the keyboard with the tree.
+        Using pnl As New VelmeMex.Products.UI.pnlLibProducts({Categories.AirDiffusers, Categories.UFHPlates}, "") With {.Dock = DockStyle.Fill}, f As New Form With {.ClientSize = New Size(1200, 800)}
+            f.Controls.Add(pnl) : f.Show()
+            Dim nodes = VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.MyTree.Tree)
+            pnl.MyTree.SelectedNode = nodes.First(Function(n) TypeOf n.Tag Is AirDiffuserTable)
+            Dim tabs = CType(pnl.Controls.Find("tbcProduct", True)(0), Infragistics.Win.UltraWinTabControl.UltraTabControl)
+            tabs.SelectedTab = tabs.Tabs.First(Function(t) t.TabPage.Controls.OfType(Of VelmeMex.Heating.Products.UI.pnlAirDiffuserModelSpecific).Any)
+            pnl.MyTree.Tree.Focus()
+            pnl.MyTree.SelectedNode = nodes.First(Function(n) TypeOf n.Tag Is UFHPlateTable)
+            Assert.AreEqual("tabModels", CType(tabs, TabControl).SelectedTab.Name)
+            Assert.IsTrue(pnl.MyTree.Tree.Focused)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub pnlLibProducts_FavoriteOfShippedFamily_SavedInUserLibrary()
         ' Each category shows the user's library beside the shipped one; a shipped family added to the favourites shows in
         ' the favourites grid and is written to the user's library file.

@@ -254,6 +254,8 @@ namespace Infragistics.Win.UltraWinTabControl
             if (_syncing || _initializing) return;
             _syncing = true;
             var selected = SelectedTab;
+            // Mono's TabControl takes the keyboard focus when its selected page changes: it goes back to the control that had it.
+            Control had = FindForm(); while (had != null && !had.Focused) had = had.Controls.Cast<Control>().FirstOrDefault(c => c.ContainsFocus);
             try
             {
                 var wanted = Tabs.Where(t => t.Visible).Select(t => { var p = t.TabPage; p.Text = t.Text; p.ToolTipText = t.ToolTipText ?? ""; return (TabPage)p; }).ToList();
@@ -278,6 +280,7 @@ namespace Infragistics.Win.UltraWinTabControl
                 var show = selected != null && selected.Visible && selected.HasPage && TabPages.Contains(selected.TabPage) ? selected.TabPage : TabCount > 0 ? TabPages[0] : null;
                 if (show != null && show != selected?.TabPage) base.SelectedIndex = -1;
                 if (show != null) base.SelectedTab = show;
+                if (had != null && had != this && Focused) had.Focus();
             }
             finally { _syncing = false; }
             MoveSharedControls();
