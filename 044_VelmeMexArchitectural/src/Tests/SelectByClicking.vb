@@ -102,6 +102,19 @@ Public Class SelectByClicking
         Assert.AreEqual(s, SelectedElement)
     End Sub
 
+    <TestMethod>
+    Public Sub NewRoom_IsNotPickedNearTheOrigin()
+        If app.CaresAboutRooms = False Then Return
+        ClickWallTool()
+        ClickBoxPoints(1, 1, 3, 3)
+        ClickRoomTool()
+        Click(2.5, 2.5)
+        ClickArrowTool()
+        ' (0.3, 0.3) is empty plan outside the walls and away from the room's label.
+        Click(0.3, 0.3)
+        Assert.IsFalse(SelectedElements.Any)
+    End Sub
+
     Private Sub Build5Walls()
         ' Joining vertex i to vertex i + 5 needs at least ten vertexes. The tests below expect all
         ' five walls to pass through Point.Zero.

@@ -511,6 +511,8 @@ Namespace Tools
             Dim textWidth = R.TextHeight * 0.8 * System.Math.Max(R.Name.Length, 10)
             Dim textHeight = R.TextHeight * 4.8
             R.TextPoint = R.Polyline.Center.Polar(System.Math.PI, textWidth / 2).Polar(-System.Math.PI / 2, textHeight / 2)
+            ' The update above built the legend box before TextPoint was set: rebuilt at the label.
+            R.UpdateGeometry()
             ' After this line the flat always equals ActiveFlat, including Nothing.
             R.Flat = Building.ActiveFlat
 
