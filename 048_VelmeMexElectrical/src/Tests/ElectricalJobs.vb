@@ -398,6 +398,23 @@ Namespace Tests
             Assert.AreSame(grid.Rows(0).ChildBands(0).Rows(pasted.Index - 1), grid.ActiveRow)
         End Sub
 
+        ''' <summary>Ctrl+V's character, which Mono hands on after the key-up that pasted when the keys come quickly, leaves the pasted circuit active, not the busbar row.</summary>
+        <TestMethod()> Public Sub CircuitsViewPasteKeyCharacterAfterThePasteKeepsThePastedRowActive()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            dist.ClipBoardCopyCircuitsCommand(False, New List(Of Circuit) From {CType(grid.Rows(0).ChildBands(0).Rows(0).ListObject, UI.CircuitRow).Circuit})
+            circuits.Action("pastecircuit")
+            Application.DoEvents()
+            Dim pasted = grid.ActiveRow
+            GetType(Control).GetMethod("OnKeyPress", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyPressEventArgs(ChrW(22))})
+            Assert.AreSame(pasted, grid.ActiveRow)
+        End Sub
+
         <TestMethod()> Public Sub CircuitsViewEditsACircuitsPowerInItsCell()
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
