@@ -57,6 +57,7 @@ namespace ElectricalDesignTestBed
         {
             // Reset replaces the main form and project entirely instead of clearing the existing
             // ones.
+            mainForm?.Dispose();
             Init();
         }
         #endregion
