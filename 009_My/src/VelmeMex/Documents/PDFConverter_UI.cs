@@ -16,9 +16,6 @@ namespace VelmeMex.Documents
             _Strings = new LocalizedStrings("common\\DocumentLauncher_" + VelmeMex.Applications.Application.Current.Language);
         }
 
-        /// <summary>
-        /// A converter error skips the Close call below and leaves the wait form showing.
-        /// </summary>
         public void ProduceView(Document Doc, string CopyToPath = null,
                                 bool OpenAfterProductionFinished = true)
         {
@@ -29,6 +26,8 @@ namespace VelmeMex.Documents
             PDFConverter converter;
             converter = new PDFConverter(License.Instance.WatermarkText1, PDFConverter.Modes.Default, PdfAType.None);
             outFdr = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString() + ".pdf");
+            try
+            {
             converter.WritePdf(Doc, outFdr);
 
             // When no copy path is given, the PDF stays in the temp folder under a GUID name, so
@@ -58,7 +57,11 @@ namespace VelmeMex.Documents
                     FileSystem.FileSystem.OpenFolderFocusFile(outFdr);
                 }
             }
-            _WaitForm.Close();
+            }
+            finally
+            {
+                _WaitForm.Close();
+            }
         }
 
         public void ProducePrint(Document Doc, string CopyToPath = null)
@@ -70,6 +73,8 @@ namespace VelmeMex.Documents
             PDFConverter converter;
             converter = new PDFConverter(License.Instance.WatermarkText1, PDFConverter.Modes.Default, PdfAType.None);
             outFdr = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString() + ".pdf");
+            try
+            {
             converter.WritePdf(Doc, outFdr);
 
             if (CopyToPath != null)
@@ -86,7 +91,11 @@ namespace VelmeMex.Documents
 
             // The wait form closes before printing starts, unlike ProduceView, which keeps it open
             // until the open attempt ends.
-            _WaitForm.Close();
+            }
+            finally
+            {
+                _WaitForm.Close();
+            }
 
             ProcessStartInfo startInfo;
             startInfo = new ProcessStartInfo();
