@@ -122,7 +122,7 @@ public class Util
         // The cast drops the fraction. Minutes are floored, not rounded, so 12.5 gives "12° 30'".
         int Degree = (int)nAngle;
         double M;
-        M = nAngle - Degree;
+        M = Abs(nAngle - Degree);
         // Minutes below 10 get a leading zero, so 12.05 gives "12° 03'".
         if (Conversion.Int(M * 60.0d) < 10.0d)
             return string.Format("{0}° 0{1}'", Degree, Conversion.Int(M * 60.0d));
@@ -555,7 +555,7 @@ public class Util
             {
                 var loopTo1 = unchecked(n - 1);
                 for (j = 0; j <= loopTo1; j++)
-                    aSys[j, i] = (float)Pow(aXY[i][0], unchecked(n - j));
+                    aSys[j, i] = Pow(aXY[i][0], unchecked(n - j));
                 // Our final constant are all at index n
                 aSys[n, i] = 1.0d;
                 // Equalized with this
@@ -699,7 +699,7 @@ public class Util
         if (x == 1.0d)
             return Pi / 2.0d;
         if (x == -1.0d)
-            return Pi * 1.5d;
+            return -Pi / 2.0d;
         return Atan(x / Sqrt((-(x * x)) + 1.0d));
     }
 
@@ -707,7 +707,7 @@ public class Util
     // ex. NormalizeArray({0.1, 3.5, 4.5, 1.2}) --> topValue = 4.5, bottomValue = 0.1 --> 0.1 becomes 0, 4.5 becomes 1 and the rest are interpolated linearly.
     public static float[] NormalizeArray(float[] array, float newMin = 0f, float newMax = 1f)
     {
-        var normalizedArray = new float[unchecked(array.Length + 1)];
+        var normalizedArray = new float[array.Length];
         float topValue = array[0];
         float bottomValue = array[0];
         foreach (float val in array)
