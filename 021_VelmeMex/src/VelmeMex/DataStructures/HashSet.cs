@@ -62,7 +62,8 @@ namespace VelmeMex.DataStructures
 
         public bool Remove(T item)
         {
-            _dic.Remove(item);
+            if (!_dic.Remove(item))
+                return false;
             _list.Remove(item);
             return true;
         }
