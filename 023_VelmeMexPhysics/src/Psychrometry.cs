@@ -174,7 +174,8 @@ namespace VelmeMex.Physics
             else
             {
                 var x = Math.Log10(pw) / Math.Log10(2.718282d);
-                // td is always 0 here, so the above-freezing fit is always used.
+                // The above-freezing fit decides which formula applies.
+                td = 6.54 + 14.526 * x + 0.7389 * Math.Pow(x, 2) + 0.09486 * Math.Pow(x, 3) + 0.4569 * Math.Pow(Math.Abs(pw), 0.1984);
                 if (td >= 0)
                 {
                     td = 6.54 + 14.526 * x;
