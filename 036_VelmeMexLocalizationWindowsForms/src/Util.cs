@@ -58,7 +58,7 @@ namespace VelmeMex.Localization.WindowsForms
                 // Tab pages put their caption on the owning tab rather than on Control.Text.
                 if (Control.GetType() == typeof(UltraTabPageControl))
                 {
-                    ((Infragistics.Win.UltraWinTabControl.UltraTabPageControl)Control).Tab.Text = Strings[Control.Name];
+                    if (Strings.ContainsKey(Control.Name)) ((Infragistics.Win.UltraWinTabControl.UltraTabPageControl)Control).Tab.Text = Strings[Control.Name];
                 }
                 else
                 {
@@ -90,7 +90,7 @@ namespace VelmeMex.Localization.WindowsForms
                 ToolStripItem Tool = (ToolStripItem)Item;
                 // Separators have no caption and are skipped.
                 if (Tool as ToolStripSeparator != null) continue;
-                Tool.Text = Strings[Tool.Name];
+                if (Strings.ContainsKey(Tool.Name)) Tool.Text = Strings[Tool.Name];
             }
         }
 
