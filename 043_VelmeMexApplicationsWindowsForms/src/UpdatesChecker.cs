@@ -90,6 +90,7 @@ namespace VelmeMex.Applications.WindowsForms.Utilities
                 response = JsonConvert.DeserializeObject<CheckForNewVersionResponse>(content);
             }
             catch { }
+            finally { client.Dispose(); }
 
             return response;
         }
