@@ -143,8 +143,8 @@ namespace VelmeMex.Applications.WindowsForms.Utilities
 
         private void linkWhatsNew_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {
-            var form = new frmWhatsNew(frmWhatsNew.WhatsNewType.LatestVersion);
-            form.ShowDialog();
+            using (var form = new frmWhatsNew(frmWhatsNew.WhatsNewType.LatestVersion))
+                form.ShowDialog();
         }
 
         private void buttonRenewSupportPlan_Click(object sender, EventArgs e)
