@@ -428,8 +428,8 @@ namespace VelmeMex.SourceCode
             // Only `.ToLower` followed by one of these characters, or at line end, is changed. For
             // example, `.ToLower()` becomes `.ToLowerInvariant()`, while `.ToLowerInvariant` is
             // left alone because `I` is not a listed follower.
-            line = prefixes.Aggregate(line, (a, b) => a.Replace(searchFor + b, replaceWith + b));
-            if (line.EndsWith(searchFor)) line = line.Replace(searchFor, replaceWith);
+            line = prefixes.Aggregate(line, (a, b) => a.Replace(searchFor + b, b == "()" ? replaceWith : replaceWith + b));
+            if (line.EndsWith(searchFor)) line = line.Substring(0, line.Length - searchFor.Length) + replaceWith;
             return line;
         }
 
