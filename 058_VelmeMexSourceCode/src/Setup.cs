@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Linq;
 using System.Text;
+using System.Text.RegularExpressions;
 
 namespace VelmeMex.SourceCode
 {
@@ -30,7 +31,7 @@ namespace VelmeMex.SourceCode
                     {
                         // Keeps only the text before the first `-destfolder`, so the source path
                         // and link are built without the destination option.
-                        add = (add.Split(new[] { "-destfolder" }, StringSplitOptions.RemoveEmptyEntries))[0].Trim();
+                        add = add.Substring(0, add.IndexOf("-destfolder", StringComparison.OrdinalIgnoreCase)).Trim();
                     }
                     // Every `..` is rewritten, not only the leading one, so a path with more than
                     // one `..` gets the deployment prefix repeated.
@@ -48,11 +49,11 @@ namespace VelmeMex.SourceCode
                     }
                     sb.AppendLine(@"<Content Include=""" + res + @""">");
 
-                    var lnk = add.Replace(@"..\Common\", "").Replace(@"*.*", "").Replace("*", "").Replace(@"libraries\greek\", @"libraries\").Replace(@"libraries\language_neutral\", @"libraries\").Trim();
+                    var lnk = Regex.Replace(add, Regex.Escape(@"..\Common\"), "", RegexOptions.IgnoreCase).Replace(@"*.*", "").Replace("*", "").Replace(@"libraries\greek\", @"libraries\").Replace(@"libraries\language_neutral\", @"libraries\").Trim();
                     // Wildcard entries keep their folder layout through the RecursiveDir, Filename
                     // and Extension metadata, because the trailing `*` is stripped from the link.
                     if (res.Contains("*")) lnk += @"%(RecursiveDir)%(Filename)%(Extension)";
-                    if (!res.Contains("*") && res.Contains("langres")) lnk += "_Greek.resx";
+                    if (!res.Contains("*") && res.ToLowerInvariant().Contains("langres")) lnk += "_Greek.resx";
                     sb.AppendLine(@"<Link>" + lnk + @"</Link>");
                     sb.AppendLine(@"<CopyToOutputDirectory>PreserveNewest</CopyToOutputDirectory>");
                     sb.AppendLine(@"</Content>");
