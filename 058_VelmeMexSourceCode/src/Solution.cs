@@ -163,7 +163,7 @@ namespace VelmeMex.SourceCode
             List<string> allLibFilenames = new DirectoryInfo(libDirPath).GetFiles().Select(f => f.FullName).ToList();
 
             // return only files referenced
-            return allLibFilenames.Where(f => solutionLibFileNames.Any(i => f.ToLowerInvariant().Contains(i.ToLowerInvariant()))).ToArray();
+            return allLibFilenames.Where(f => solutionLibFileNames.Any(i => Path.GetFileName(f).ToLowerInvariant() == i.ToLowerInvariant())).ToArray();
         }
 
         private string GetLibFilename(string line)
