@@ -193,7 +193,7 @@ namespace VelmeMex.Tests
             if(items.First().Item is Enum)
                 combo.SelectedItem = items.Single(i => (int)(object)i.Item == (int)itemToSelect);
             else
-                combo.SelectedItem = items.Single(i => (object)i.Item == itemToSelect);
+                combo.SelectedItem = items.Single(i => Equals((object)i.Item, itemToSelect));
         }
 
 
@@ -213,9 +213,9 @@ namespace VelmeMex.Tests
             var numericUpDown = FocusedPanelTester.GetControl<NumericUpDown>(numericUpDownName);
             // Setting Value to its current value raises no ValueChanged, so it is first moved away
             // by 0.001 to force the change handlers to run. If newValue - 0.001 falls below
-            // Minimum, that assignment throws.
+            // Minimum, it is moved up by 0.001 instead.
             if (numericUpDown.Value == newValue)
-                numericUpDown.Value = newValue - 0.001M;
+                numericUpDown.Value = newValue - 0.001M >= numericUpDown.Minimum ? newValue - 0.001M : newValue + 0.001M;
             numericUpDown.Value = newValue;
         }
 
