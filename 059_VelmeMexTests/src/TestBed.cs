@@ -160,7 +160,7 @@ namespace VelmeMex.Tests
                 var tb = allTestBeds.FirstOrDefault(t => t.FullName.Contains("TestBed.dll") == true && t.FullName.Contains(appName) == true);
                 if (tb == null)
                 {
-                    string fnames = allTestBeds.ToList().Select(t => t.Name).ToList().Aggregate((a, b) => a + ", " + b);
+                    string fnames = string.Join(", ", allTestBeds.Select(t => t.Name));
                     throw new Exception("Could not find a test bed for " + appName + ". Available test beds in " + outputDir.FullName + " are: " + fnames + ". You probably need to rebuild the solution");
                 }
                 return tb.FullName;
@@ -171,7 +171,10 @@ namespace VelmeMex.Tests
                 // The exe name without its extension is matched as a substring of the test bed
                 // path, e.g. "Foo.exe" gives "Foo", which matches "FooTestBed.dll".
                 string exeName = outputDir.GetFiles("*.exe")[0].Name.Replace(".exe", "");
-                testBedFile = allTestBeds.FirstOrDefault(t => t.FullName.Contains(exeName) == true).FullName;
+                FileInfo tbFile = allTestBeds.FirstOrDefault(t => t.FullName.Contains(exeName) == true);
+                if (tbFile == null)
+                    throw new Exception("Could not find a test bed for " + exeName + " in " + outputDir.FullName + ". You probably need to rebuild the solution");
+                testBedFile = tbFile.FullName;
                 return testBedFile;
             }
         }
