@@ -16,7 +16,10 @@ namespace VelmeMex.TSystem.IO
         public TempFile(string extension)
         {
             extension = extension.Replace(".", ""); //remove dot
-            Path = System.IO.Path.GetTempFileName().Replace(".tmp", "." + extension);
+            string tempName = System.IO.Path.GetTempFileName();
+            Path = tempName.Replace(".tmp", "." + extension);
+            if (tempName != Path)
+                System.IO.File.Delete(tempName);
         }
 
         public void Dispose()
