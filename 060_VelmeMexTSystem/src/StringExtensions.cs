@@ -134,13 +134,15 @@ namespace VelmeMex.TSystem
     }
 
     /// <summary>
-    /// Matches are counted without overlap, so "aaaa" contains "aa" twice. An empty subString never
-    /// advances the position.
+    /// Matches are counted without overlap, so "aaaa" contains "aa" twice. An empty subString gives
+    /// 0.
     /// </summary>
     public static int CountStringOccurrencesOf(this string input, string subString)
     {
       var occurrences = 0;
       var position = 0;
+      if (subString.Length == 0)
+        return 0;
       while ((position = input.IndexOf(subString, position, StringComparison.Ordinal)) != -1)
       {
         position += subString.Length;
@@ -276,7 +278,7 @@ namespace VelmeMex.TSystem
     /// </summary>
     public static string GetEllipsis(this string input, int maxLength)
     {
-      if (input.Length < maxLength)
+      if (input.Length <= maxLength)
         return input;
       return input.Substring(0, maxLength) + "...";
     }
@@ -323,7 +325,7 @@ namespace VelmeMex.TSystem
         if (currField == "")
         {
           currField = field;
-          if (!field.StartsWith("\""))
+          if (!field.StartsWith("\"") || (field.Length > 1 && field.EndsWith("\"")))
           {
             yield return currField;
             currField = "";
