@@ -154,13 +154,15 @@ namespace VelmeMex.TSystem
             double upper = double.MaxValue, lower = double.MinValue;
             for (int i = 0; i < sorted.Length; i++)
             {
-                // Ascending order makes the last element below win here, and the last element
-                // above win in the next check. Above-elements are visited from the largest down,
-                // so the result is the nearest one.
+                // Ascending order makes the last element below win here. The loop stops at the
+                // first element above, so the result is the nearest one.
                 if (number > sorted[i])
                     upper = sorted[i];
                 if (number < sorted[i])
+                {
                     lower = sorted[i];
+                    break;
+                }
             }
 
             return new double[] { upper, lower };
@@ -292,8 +294,8 @@ namespace VelmeMex.TSystem
             AreEqual = true;
             alines = a.Split(new string[] { Environment.NewLine }, StringSplitOptions.None);
             blines = b.Split(new string[] { Environment.NewLine }, StringSplitOptions.None);
-            // Lines beyond the shorter text are never compared. A text that only has extra lines
-            // gives AreEqual true, with Description left null.
+            // Lines beyond the shorter text are not compared character by character. A text that
+            // only has extra lines is reported as differing at the first extra line.
             int minLength = Math.Min(alines.Length, blines.Length);
 
             for (int i = 0; i < minLength; i++)
@@ -314,6 +316,13 @@ namespace VelmeMex.TSystem
                     Description += new string(' ', ColumnIndexDiff.Value) + "^";
                     return;
                 }
+            }
+            if (alines.Length != blines.Length)
+            {
+                ColumnIndexDiff = 0;
+                LineIndexDiff = minLength;
+                AreEqual = false;
+                Description = $"Difference found at line {LineIndexDiff + 1}, column {ColumnIndexDiff}{Environment.NewLine}";
             }
         }
 
@@ -343,9 +352,8 @@ namespace VelmeMex.TSystem
         }
         public void SaveIn(string path)
         {
-            // Description already starts with this same header line, so the saved file shows it
-            // twice.
-            string text = $"Difference found at line {LineIndexDiff + 1}, column {ColumnIndexDiff}{Environment.NewLine}{Description}";
+            // Description already starts with the header line.
+            string text = Description;
             text += Environment.NewLine + Environment.NewLine + "String A:" + Environment.NewLine;
             text += string.Join(Environment.NewLine, alines);
             text += Environment.NewLine + Environment.NewLine + "String B:" + Environment.NewLine;
@@ -363,8 +371,9 @@ namespace VelmeMex.TSystem
             string[,] result = new string[table.Rows.Count, table.Columns.Count];
 
             //assign column names
-            for (int i = 0; i < table.Columns.Count; i++)
-                result[0, i] = table.Columns[i].ColumnName.Replace(Environment.NewLine, string.Empty);
+            if (table.Rows.Count > 0)
+                for (int i = 0; i < table.Columns.Count; i++)
+                    result[0, i] = table.Columns[i].ColumnName.Replace(Environment.NewLine, string.Empty);
 
             //assign values
             for (int col = 0; col < table.Columns.Count; col++)
@@ -540,9 +549,9 @@ namespace VelmeMex.TSystem
         {
             try
             {
-                // Every argument goes through float, so doubles lose precision before formatting.
-                // A non-numeric argument becomes the exception message instead of throwing.
-                var tmp = Convert.ToSingle(arg);
+                // Every argument goes through double before formatting. A non-numeric argument is
+                // formatted as it is.
+                var tmp = Convert.ToDouble(arg);
                 bool isValidValueToReplace = false;
                 switch (_option)
                 {
@@ -565,9 +574,11 @@ namespace VelmeMex.TSystem
                     return _stringForZeroValues;
                 return tmp.ToString(fmt);
             }
-            catch (Exception e)
+            catch (Exception)
             {
-                return e.Message;
+                if (arg is IFormattable formattable)
+                    return formattable.ToString(fmt, System.Globalization.CultureInfo.CurrentCulture);
+                return arg?.ToString() ?? string.Empty;
             }
         }
     }
@@ -603,17 +614,23 @@ namespace VelmeMex.TSystem
                 process.ErrorDataReceived += (sender, e) => logger(e.Data);                
             }
             process.Start();
+            if(logger!=null)
+                process.BeginOutputReadLine();
             if (waitForExit)
             {
-                if(logger!=null)
-                    process.BeginOutputReadLine();
                 // WaitForExit() without a timeout also waits until asynchronous output has been
                 // fully received. The last callback passes null Data.
                 process.WaitForExit();
-                return new ShellExecuteResult() { ExitCode = process.ExitCode };
+                var result = new ShellExecuteResult() { ExitCode = process.ExitCode };
+                process.Dispose();
+                return result;
             }
             else
+            {
+                if (logger == null)
+                    process.Dispose();
                 return new ShellExecuteResult() { ExitCode = 0 };
+            }
         }
     }
     public class SimpleLocalization
