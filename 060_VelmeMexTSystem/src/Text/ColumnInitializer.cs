@@ -24,8 +24,8 @@ namespace VelmeMex.TSystem.Text
     }
 
     /// <summary>
-    /// The property must exist exactly once by name, otherwise Single throws. A null value throws
-    /// in ConvertToString.
+    /// The property must exist exactly once by name, otherwise Single throws. A null value yields
+    /// a null string from ConvertToString.
     /// </summary>
     public string GetValue(object item)
     {
@@ -41,7 +41,7 @@ namespace VelmeMex.TSystem.Text
     {
       if (value is double)
         return ((double)value).ToString("N3", System.Globalization.CultureInfo.InvariantCulture);
-      return value.ToString();
+      return value?.ToString();
     }
 
     public static List<ColumnInitializer> FromPropertyNames(string[] propertyNames)
@@ -70,7 +70,7 @@ namespace VelmeMex.TSystem.Text
         values.Add(Header);
 
       // Null cells are skipped; the header counts only when headers are shown.
-      Width = values.Where(v => v != null).Max(v => v.Length);
+      Width = values.Where(v => v != null).Select(v => v.Length).DefaultIfEmpty(0).Max();
     }
   }
 
