@@ -211,7 +211,7 @@ namespace VelmeMex.TSystem.Text
       var newTop = "┌" + new string('─', (width - 2)) + "┐" + Environment.NewLine;
       // Pads so the closing bar lines up: width 20 and header "Cars" (4) gives "│ " + 4 + 13
       // spaces + "│" = 20.
-      newTop += "│ " + header + new string(' ', (width - header.Length - 3)) + "│" + Environment.NewLine;
+      newTop += "│ " + header + new string(' ', Math.Max(0, width - header.Length - 3)) + "│" + Environment.NewLine;
       // The old top border becomes an inner divider under the title.
       var oldTop = table.Substring(0, width).Replace("┌", "├").Replace("┐", "┤");
       var rest = table.Substring(width);
