@@ -23,7 +23,7 @@ namespace VelmeMex.TSystem
 
     public static System.Version GetVersion3Parts(System.Version version)
     {
-      return new System.Version(version.Major, version.Minor, version.Build);
+      return new System.Version(version.Major, version.Minor, Math.Max(version.Build, 0));
     }
   }
 }
