@@ -74,7 +74,7 @@ namespace VelmeMex.TSystem.Xml
       if (text.EndsWith("/>"))
       {
         var tag = text.GetBetween("<", "/>", false).Trim();
-        return ("<" + tag + "></" + tag + ">").Trim();
+        return GetEquivalent("<" + tag + "></" + tag + ">").Trim();
       }
 
       return GetEquivalent(text).Trim();
