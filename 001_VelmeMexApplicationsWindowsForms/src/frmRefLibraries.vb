@@ -32,7 +32,6 @@ Public Class frmRefLibraries
 		R.Add(New RibbonTab("pnlLibDescriptions", Strings.LocalizedString("TabDescriptions"), GetType(Libraries.WindowsForms.pnlDescriptions).Name))
 		R.Add(New RibbonTab("TabLibWeatherFiles", SimpleLocalization.L("Climate data", "Κλιματικά δεδομένα"), GetType(WeatherFiles.UI.pnlLibWeatherFiles).Name))
 		R.Add(New RibbonTab("TabLibEngineers", Strings.LocalizedString("TabEngineers"), GetType(Libraries.WindowsForms.pnlEngineers).Name))
-		R.Add(New RibbonTab("TabLibWeatherFiles", SimpleLocalization.L("Weather files", "Κλιματικά δεδομένα"), GetType(WeatherFiles.UI.pnlLibWeatherFiles).Name))
 
 		R.Add(New RibbonTab("pnlLibElectricalSymbols", Strings.LocalizedString("TabElectricalSymbols"), GetType(pnlLibElectricalSymbols).Name))
 		' The circuits tab is left out when ForBravotix holds; its factory in CreatePanel
