@@ -86,7 +86,7 @@ Public MustInherit Class ProjectConverterBase
         dir = Win32.Registry.GetRegistryValue(sKeyName, "Databases")
 
         'Ensure trailing backslash
-        If Not dir.EndsWith("\") Then dir += "\"
+        If dir <> "" AndAlso Not dir.EndsWith("\") Then dir += "\"
       End If
 
       ' Callers get only an existing folder, so "" is the single failure value.
