@@ -28,9 +28,8 @@ Public Class ProjectTemplate
         Try
           Return Drawing.Image.FromStream(ims)
         Catch ex As Exception
-          Return Nothing
-        Finally
           ims.Close()
+          Return Nothing
         End Try
       Else
         Return Nothing
