@@ -174,7 +174,7 @@ Public Class FileHashTable
                 If Not HashDate.HasValue Then
                     Return String.Empty
                 Else
-                    Return HashDate.Value.ToString(DateFormat)
+                    Return HashDate.Value.ToString(DateFormat, CultureInfo.InvariantCulture)
                 End If
             End Get
         End Property
