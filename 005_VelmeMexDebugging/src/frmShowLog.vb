@@ -26,7 +26,7 @@ Public Class frmShowLog
                                                End Sub
     End Sub
 
-    Private Sub RefreshGrid()
+    Private Sub RefreshGrid(Optional item As LogItem = Nothing)
         ' Rows can be Nothing before any data is bound; the status is then blanked.
         If GridLogs.Rows Is Nothing Then
             LabelInfo.Text = String.Empty
@@ -46,6 +46,10 @@ Public Class frmShowLog
 
         ' All columns are read-only despite the designer's edit click action.
         e.Layout.Bands(0).Columns.Cast(Of UltraGridColumn).ToList.ForEach(Sub(c) c.CellActivation = Activation.NoEdit)
+    End Sub
+
+    Private Sub frmShowLog_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        RemoveHandler Logger.ItemAdded, AddressOf RefreshGrid
     End Sub
 
     Private Sub ToolStripButtonRefresh_Click(sender As Object, e As EventArgs) Handles ToolStripButtonRefresh.Click
