@@ -54,8 +54,13 @@ Public Class Projects
         ' Path.GetTempFileName creates an empty file with a unique name, so Save writes to a
         ' path that already exists on disk.
         Dim CrtProjectSavePath = Path.GetTempFileName
-        Dim success = TestBed.Current.project.Save(CrtProjectSavePath)
-        Assert.AreEqual(Project.SaveProjectResult.Ok, success)
+        Try
+            Dim success = TestBed.Current.project.Save(CrtProjectSavePath)
+            Assert.AreEqual(Project.SaveProjectResult.Ok, success)
+        Finally
+            TestBed.Current.project.Unlock()
+            System.IO.File.Delete(CrtProjectSavePath)
+        End Try
     End Sub
 
     <TestMethod> Public Sub SavedProjectOpensBack()
