@@ -90,7 +90,7 @@ Public Class pnlEditSettings
             Try
                 _Settings.Save()
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "Save failed", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
         End If
     End Sub
@@ -225,7 +225,7 @@ Public Class pnlEditSettings
         End Try
     End Sub
     Private Sub btnExportImage_Click(sender As Object, e As EventArgs) Handles ButtonSaveLogoAs.Click
-        Dim wtr As SaveFileDialog = New SaveFileDialog()
+        Using wtr As SaveFileDialog = New SaveFileDialog()
         Dim img As Image = Nothing
         Dim opt As Boolean = True
         If opt = (sender Is ButtonSaveLogoAs) Then
@@ -244,6 +244,7 @@ Public Class pnlEditSettings
                 End Try
             End If
         End If
+        End Using
     End Sub
     Private Sub HideExtras()
         ' 72 leaves room for only the title and first subtitle, which stay visible.
