@@ -216,11 +216,13 @@ Public Class SchemaInfo
             Next
 
             SInfos(lHash).Add(lNewSchema)
+            SchemaInfos.Add(lNewSchema)
             Return lNewSchema
         Else
             ' The first schema with this hash opens a new bucket.
             SInfos.Add(lHash, New List(Of SchemaInfo))
             SInfos(lHash).Add(lNewSchema)
+            SchemaInfos.Add(lNewSchema)
             Return lNewSchema
         End If
     End Function
@@ -300,6 +302,7 @@ Public Class SchemaInfo
         If sm.OldFieldName <> OldFieldName Then Return False
         If sm.Category <> Category Then Return False
         If sm.StoreDecimalPlaces <> StoreDecimalPlaces Then Return False
+        If sm.ResourceFile <> ResourceFile Then Return False
         If sm.Comments <> Comments Then Return False
         If sm.Symbol <> Symbol Then Return False
         If sm.PropertyType <> PropertyType Then Return False
