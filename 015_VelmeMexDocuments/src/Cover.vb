@@ -131,7 +131,7 @@ Public Class Cover
 			' Image.FromFile keeps the file locked until the image is disposed.
 			LogoImage = System.Drawing.Image.FromFile(LogoFullPath)
 		End If
-		Return Cover.Reports(Document, Language, Title, Subtitle1, Subtitle2, Subtitle3, LogoImage, FooterDate, AddressStr, DateStr)
+		Return Cover.Reports(Document, Language, Title, Subtitle1, Subtitle2, Subtitle3, LogoImage, DateStr, ProjectAddress:=AddressStr)
 	End Function
 
 	Public Shared Function Reports(ByVal Document As Document, ByVal Language As String, ByVal Title As String, ByVal Subtitle1 As String, ByVal Subtitle2 As String, ByVal Subtitle3 As String, ByVal LogoImage As System.Drawing.Image, ByVal DateStr As String,
