@@ -267,7 +267,8 @@ Public Class Document
 
 
     ''' <summary>
-    ''' Starts from the template's DefaultSection, then replaces its orientation and paper size. The
+    ''' Starts from the template's DefaultSection, or from a fresh section with this Title when no
+    ''' template is set, then replaces its orientation and paper size. The
     ''' new section becomes active, so later Add calls go to it.
     ''' </summary>
     Public Function NewSection(Title As String,
@@ -275,7 +276,8 @@ Public Class Document
                         Optional PaperSize As Section.PaperSizes = Section.PaperSizes.A4) As Section
 
 
-        Dim s = _Template.DefaultSection.Copy
+        Dim s As Section
+        If _Template Is Nothing Then s = New Section(Title, PageOrientation, PaperSize, -1) Else s = _Template.DefaultSection.Copy
         s.Orientation = PageOrientation
         s.PaperSize = PaperSize
 
@@ -341,7 +343,7 @@ Public Class Document
         ' this document.
         ret._ActiveSection = ret._Sections(0)
 
-        ret._Template = _Template.Copy
+        If _Template IsNot Nothing Then ret._Template = _Template.Copy
 
         Return ret
     End Function
@@ -581,7 +583,7 @@ Public Class Document
 
         If GetStyle("ElectricianStamp") Is Nothing Then Styles.Add(New Style("ElectricianStamp", Style.StyleType.Plain, "Arial", 7, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing))
         If GetStyle("Stamp") Is Nothing Then Styles.Add(New Style("Stamp", Style.StyleType.Plain, "Arial", 8, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing))
-        If GetStyle("Times10BoldUnderline") Is Nothing Then Styles.Add(New Style("Times10BoldUnderline", Style.StyleType.Plain, "Times", 9, Style.HorizontalAlignments.Left, True, False, True, 0, 0, Nothing, Nothing))
+        If GetStyle("Times10BoldUnderline") Is Nothing Then Styles.Add(New Style("Times10BoldUnderline", Style.StyleType.Plain, "Times", 10, Style.HorizontalAlignments.Left, True, False, True, 0, 0, Nothing, Nothing))
 
     End Sub
 
