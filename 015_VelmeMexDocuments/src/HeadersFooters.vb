@@ -168,8 +168,8 @@ Public Class HeadersFooters
     Public Shared Function SimpleFooter(Style As Style, Optional Alignment As Style.HorizontalAlignments = Documents.Style.HorizontalAlignments.Center) As Paragraph
         Dim FooterParagraph As Paragraph
 
-        ' Page number only, with no total; Undefined sets no alignment override on the paragraph.
-        FooterParagraph = New Paragraph("<PAGENR>", Style, Documents.Style.HorizontalAlignments.Undefined)
+        ' Page number only, with no total; the paragraph takes the requested alignment.
+        FooterParagraph = New Paragraph("<PAGENR>", Style, Alignment)
         Return FooterParagraph
     End Function
 
