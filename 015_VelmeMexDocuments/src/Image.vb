@@ -51,6 +51,8 @@ Public Class Image
     Public Overrides Function Copy() As Element
         Dim x As New Image(URL, Width, NewLineAfter, HorizontalAlignment)
         x.bg = bg
+        x.Height = Height
+        x.IsCached = IsCached
         Return x
     End Function
 
