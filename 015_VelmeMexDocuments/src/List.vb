@@ -52,7 +52,7 @@ Public Class List
     ''' </summary>
     ''' <returns></returns>
     Public Overrides Function Copy() As Element
-        Return New List(Style, Items, NumberingStyle)
+        Return New List(Style, New System.Collections.Generic.List(Of String)(Items), NumberingStyle)
     End Function
 
 End Class
