@@ -76,7 +76,11 @@ Public Class PDFConverter
     End Sub
 
     Public Function Write(document As Document, Optional filePath As String = "") As String Implements Converter.Write
-        If String.IsNullOrWhiteSpace(filePath) Then filePath = System.IO.Path.GetTempFileName.Replace(".tmp", ".pdf")
+        If String.IsNullOrWhiteSpace(filePath) Then
+            Dim tempPath As String = System.IO.Path.GetTempFileName
+            System.IO.File.Delete(tempPath)
+            filePath = tempPath.Replace(".tmp", ".pdf")
+        End If
 
         Try
             Dim content As Byte() = CreatePdf(document)
@@ -131,6 +135,7 @@ Public Class PDFConverter
         For Each s As Section In document.ContentSections
             If cancellationPending Then Return Nothing
             WriteSection(s)
+            If cancellationPending Then Return Nothing
 
         Next
 
@@ -189,9 +194,12 @@ Public Class PDFConverter
             ' PDF/A needs an output intent. The sRGB profile is read from the ColorProfiles
             ' folder beside the assembly, and a missing file throws, which Write reports as an
             ' exception.
-            Dim pdfaDoc = New PdfADocument(writer, conformanceLevel, New PdfOutputIntent("Custom", "", "https://www.color.org", "sRGB IEC61966-2.1", New System.IO.FileStream(iccProfilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)))
+            Dim pdfaDoc As PdfADocument
+            Using iccStream As New System.IO.FileStream(iccProfilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                pdfaDoc = New PdfADocument(writer, conformanceLevel, New PdfOutputIntent("Custom", "", "https://www.color.org", "sRGB IEC61966-2.1", iccStream))
+            End Using
             pdfaDoc.SetTagged()
-            Dim specPdfAImages As List(Of PdfAType) = New List(Of PdfAType) From {PdfAType.PdfA1B, PdfAType.PdfA3A}
+            Dim specPdfAImages As List(Of PdfAType) = New List(Of PdfAType) From {PdfAType.PdfA3A}
             If specPdfAImages.Contains(pdfAType) Then
                 ' 1b. Adding optional content properties structure and BaseState feature (OCProperties dictionary) graphic blocks
                 Dim catalog As PdfCatalog = pdfaDoc.GetCatalog()
@@ -433,6 +441,7 @@ Public Class PDFConverter
             Dim pdfPage As PDFPage = CType(element, PDFPage)
             Dim srcDoc As New PdfDocument(New PdfReader(CType(element, PDFPage).Filepath))
             srcDoc.CopyPagesTo(1, 1, Me.pdfDoc)
+            srcDoc.Close()
             Exit Sub
         End If
 
@@ -696,10 +705,11 @@ Public Class PDFConverter
         Else
             ' With neither a file nor a bitmap, a blank 16×16 PNG stands in so layout still
             ' gets an image.
-            Dim bmp As System.Drawing.Bitmap = New System.Drawing.Bitmap(16, 16)
-            Using ms = New System.IO.MemoryStream
-                bmp.Save(ms, ImageFormat.Png)
-                imageData = ImageDataFactory.Create(ms.ToArray)
+            Using bmp As System.Drawing.Bitmap = New System.Drawing.Bitmap(16, 16)
+                Using ms = New System.IO.MemoryStream
+                    bmp.Save(ms, ImageFormat.Png)
+                    imageData = ImageDataFactory.Create(ms.ToArray)
+                End Using
             End Using
         End If
 
@@ -832,6 +842,7 @@ Public Class PDFConverter
         image.SetRotationAngle(CSng(DToR(pdfPage.Rotation)))
         image.SetPadding(0)
         image.SetHorizontalAlignment(HorizontalAlignment.CENTER)
+        pdfFile.Close()
 
         Return image
 
