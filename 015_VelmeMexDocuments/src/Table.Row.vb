@@ -86,8 +86,8 @@ Partial Class Table
         ''' <param name="Table">The table-parent object instance</param>
         Public Function GetAllCells(ByVal Table As Table) As List(Of Cell)
             ' Own cells get Index set to their position, which changes the real cells. Copies
-            ' of spanning cells from earlier rows are inserted at their position in their own
-            ' row and marked RowSpanned. For example, own cells [A, B] and a cell S at
+            ' of spanning cells from earlier rows are inserted where their start column falls in
+            ' this row and marked RowSpanned. For example, own cells [A, B] and a cell S at
             ' position 0 of the row above give [copy of S, A, B]. When no cells span into the
             ' row, the row's own Cells list is returned, not a copy.
             Dim cellsFromOtherRows As List(Of Cell) = Table.GetRowSpannedCellsAffectingRow(Me)
@@ -97,17 +97,35 @@ Partial Class Table
                     c.Index = Cells.IndexOf(c)
                     allcells.Add(c)
                 Next
-                For Each cellFromOtherRow As Cell In cellsFromOtherRows
+                For Each cellFromOtherRow As Cell In cellsFromOtherRows.OrderBy(Function(x) StartColumn(Table, x)).ToList()
                     Dim tmp As Cell = cellFromOtherRow.Copy
                     tmp.Index = cellFromOtherRow.Row.Cells.IndexOf(cellFromOtherRow)
                     tmp.RowSpanned = True
-                    allcells.Insert(tmp.Index, tmp)
+                    allcells.Insert(InsertPosition(allcells, StartColumn(Table, cellFromOtherRow)), tmp)
                 Next
                 Return allcells
             Else
                 Return Cells
             End If
 
+        End Function
+
+        Private Shared Function StartColumn(ByVal Table As Table, ByVal cell As Cell) As Integer
+            Dim col As Integer = 0
+            For Each c As Cell In cell.Row.GetAllCells(Table)
+                If c Is cell Then Exit For
+                col += c.ColumnSpan
+            Next
+            Return col
+        End Function
+
+        Private Shared Function InsertPosition(ByVal cells As List(Of Cell), ByVal column As Integer) As Integer
+            Dim col As Integer = 0
+            For i As Integer = 0 To cells.Count - 1
+                If col >= column Then Return i
+                col += cells(i).ColumnSpan
+            Next
+            Return cells.Count
         End Function
 
         ''' <summary>
