@@ -83,7 +83,7 @@ Public Class Template
         ' logo. The paragraph still carries the header style.
         T.DefaultSection.FirstPageHeader = New Paragraph("", HF, Style.HorizontalAlignments.Undefined)
         ' Odd pages show the document title, and even pages show the section title.
-        T.DefaultSection.OddPageHeader = HeadersFooters.HeaderWithLogo(DocTitle, HF, HeaderLogo, True, T.DefaultSection.PageWidth)
+        T.DefaultSection.OddPageHeader = HeadersFooters.HeaderWithLogo(DocTitle, HF, HeaderLogo, True, T.DefaultSection.PageNetWidth)
         T.DefaultSection.EvenPageHeader = HeadersFooters.HeaderWithLogo(SectionTitle, HF, HeaderLogo, False, T.DefaultSection.PageNetWidth)
         ' Footers read "Σελίδα X από Y". First and odd pages align left and even pages align
         ' right, so the number sits on opposite sides of facing pages.
@@ -272,7 +272,7 @@ Public Class Template
         Dim SV As New Style("SmallValue", Style.StyleType.Plain, "Arial", 8.25, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
         Dim T1V As New Style("ExtraSmallValue", Style.StyleType.Plain, "Arial", 7.5, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
         Dim T2V As New Style("ExtraExtraSmallValue", Style.StyleType.Plain, "Arial", 7, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
-        Dim V As New Style("Value", Style.StyleType.Plain, "Arial", 9.75, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
+        Dim V As New Style("Value", Style.StyleType.Plain, "Arial", 9, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
         Dim LV As New Style("LargeValue", Style.StyleType.Plain, "Arial", 9.75, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
         Dim XLV As New Style("ExtraLargeValue", Style.StyleType.Plain, "Arial", 10.75, Style.HorizontalAlignments.Left, False, False, False, 0, 0, Nothing, Nothing)
         Dim SU As New Style("SmallUnit", Style.StyleType.Plain, "Arial", 8.25, Style.HorizontalAlignments.Left, True, False, False, 0, 0, Nothing, Nothing)
