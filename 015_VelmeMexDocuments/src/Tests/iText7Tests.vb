@@ -87,7 +87,7 @@ Namespace Tests
     End Function
 
     Public Sub ReproduceLayoutBug()
-        Produce(GetTestDocument, Type.Old)
+        Produce(GetTestDocument, Type.[New])
     End Sub
 
     Public Function GetTestDocument() As Document
