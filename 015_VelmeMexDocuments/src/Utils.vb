@@ -6,7 +6,10 @@ Public Class Utils
         Dim imageStream As System.IO.Stream = assembly.GetManifestResourceStream(imageName)
 
         Using (imageStream)
-            Dim img As Drawing.Image = Drawing.Image.FromStream(imageStream)
+            Dim memStream As New System.IO.MemoryStream()
+            imageStream.CopyTo(memStream)
+            memStream.Position = 0
+            Dim img As Drawing.Image = Drawing.Image.FromStream(memStream)
             Dim isPng As Boolean = img.RawFormat.Equals(Drawing.Imaging.ImageFormat.Png)
             Dim isJpeg As Boolean = img.RawFormat.Equals(Drawing.Imaging.ImageFormat.Jpeg)
             Return img
