@@ -30,8 +30,9 @@ Public Class iTextResource
         Dim memoryStream As New MemoryStream()
         ' The name is used as the full manifest resource name, and no namespace prefix is
         ' added.
-        Dim stream As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(resourceName)
-        stream.CopyTo(memoryStream)
+        Using stream As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(resourceName)
+            stream.CopyTo(memoryStream)
+        End Using
         Return memoryStream.ToArray()
     End Function
 
