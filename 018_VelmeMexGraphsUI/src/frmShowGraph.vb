@@ -20,6 +20,7 @@ Partial Public Class frmShowGraph
     Dim _VerDispl As Double = 0
     Dim _Rows As Integer
     Dim _RowItems As Integer = 0
+    Dim _RowMaxHeight As Double = 0
     Dim _OverrideTextHeight As Double = -1
     Dim _OverrideCircleRadius As Double = -1
     Dim _DrawLabels As Boolean = True
@@ -91,11 +92,11 @@ Partial Public Class frmShowGraph
 
     Private Sub SketchGraph()
         If vd.BaseControl.ActiveDocument Is Nothing Then Exit Sub
-        ' Every entity is cleared first, including figures added by AddIteration. With the Rows
-        ' constructor _g is Nothing, so a change in any size box leaves the view empty.
+        ' Every entity is cleared first. With the Rows constructor _g is Nothing, so the view is
+        ' left as it is and figures added by AddIteration stay.
+        If _g Is Nothing Then Exit Sub
         vd.BaseControl.ActiveDocument.Model.Entities.RemoveAll()
 
-        If _g Is Nothing Then Exit Sub
         For Each fig In GetGraphSketch(_g, vd.BaseControl.ActiveDocument, _LabelUnmarkedNodes, _Title, _Highlighted, _paths,
                                        GraphBox:=Nothing, OverrideTextHeight:=_OverrideTextHeight,
                                        OverrideCircleRadius:=_OverrideCircleRadius, DrawLabels:=_DrawLabels,
@@ -135,11 +136,13 @@ Partial Public Class frmShowGraph
         mtx.TranslateMatrix(New gPoint(_HorDispl, _VerDispl))
         _HorDispl += GBox.Width * 1.5
         _RowItems += 1
+        If GBox.Height > _RowMaxHeight Then _RowMaxHeight = GBox.Height
         If _RowItems = _Rows Then
             _RowItems = 0
-            ' The row drop uses only the height of the graph that closes the row and moves toward
+            ' The row drop uses the tallest graph of the row and moves toward
             ' negative Y. A Rows value of 0 or less never matches, so all graphs stay in one row.
-            _VerDispl -= GBox.Height * 1.5
+            _VerDispl -= _RowMaxHeight * 1.5
+            _RowMaxHeight = 0
             _HorDispl = 0
         End If
 
@@ -356,18 +359,17 @@ Partial Public Class frmShowGraph
         Dim FractionSize = Math.PI * 2 / fractionCount
 
         For i = 1 To fractionCount
-            ' Candidates run from pi/8 to pi in steps of pi/8, so labels only go to angles in that
-            ' range. FractionSize is twice the step.
-            Dim ang = (Math.PI / fractionCount) * i
+            ' Candidates run from pi/4 to 2*pi in steps of FractionSize, covering the full turn.
+            Dim ang = FractionSize * i
             Dim occupied = False
 
             For Each l In n.links
                 Dim linkAngle = n.GetAngle(l.Node)
                 ' A candidate counts as taken when it lies strictly less than 45 degrees from a
-                ' link angle, using the raw difference with no wrap-around. With one link at angle
-                ' 0, pi/8 is 0.39 away and taken, while pi/4 is exactly 0.785 away and is
-                ' returned.
-                If Math.Abs(ang - linkAngle) < FractionSize Then
+                ' link angle, measuring the difference around the full turn. With one link at
+                ' angle 0, pi/4 is exactly 0.785 away and is returned.
+                Dim diff = Math.Abs(ang - linkAngle) Mod (Math.PI * 2)
+                If Math.Min(diff, Math.PI * 2 - diff) < FractionSize Then
                     occupied = True
                     Exit For
                 End If
