@@ -21,6 +21,8 @@ Public Class PolygonDetector
     ''' </summary>
     Public Function Solve(ByVal lines As List(Of Line), Optional ByVal Debug As Boolean = False) As List(Of Polygon)
         _Debug = Debug
+        _Nodes.Clear()
+        _Paths.Clear()
 
         ' show
         If Debug Then
@@ -346,7 +348,7 @@ Public Class PolygonDetector
             Next
 
             For Each p In dic
-                Dim minDist As Double = 999999
+                Dim minDist As Double = Double.MaxValue
                 Dim minNode As PNode = Nothing
                 For Each l In p.Value
                     Dim d = Distance(l)
