@@ -140,8 +140,11 @@ Public MustInherit Class DataTableLibrary
             ' The file always holds base units. Values are converted back after writing so the
             ' data in memory stays in current units.
             AllValuesToBaseUnits()
-            _Data.WriteXml(_filename, XmlWriteMode.WriteSchema)
-            AllValuesToCurrentUnits()
+            Try
+                _Data.WriteXml(_filename, XmlWriteMode.WriteSchema)
+            Finally
+                AllValuesToCurrentUnits()
+            End Try
             _Data.AcceptChanges()
             RaiseEvent LibrarySaved()
             _dirty = False
@@ -159,8 +162,11 @@ Public MustInherit Class DataTableLibrary
         End If
         Try
             AllValuesToBaseUnits()
-            _Data.WriteXml(FileName, XmlWriteMode.WriteSchema)
-            AllValuesToCurrentUnits()
+            Try
+                _Data.WriteXml(FileName, XmlWriteMode.WriteSchema)
+            Finally
+                AllValuesToCurrentUnits()
+            End Try
             _Data.AcceptChanges()
         Catch ex As Exception
             Throw New LibXMLError(ex)
