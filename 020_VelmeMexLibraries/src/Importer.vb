@@ -51,8 +51,8 @@ Public Class Importer
     Public Function Import(Of T As New)(ByVal file As String) As IEnumerable(Of T)
         'read the lines of the file
         Dim lines As String() = IO.File.ReadAllLines(file)
-        ' The first line is always skipped as a header.
-        Return (From l In lines.Skip(1) Select GetObjectFromLine(Of T)(l)).ToList()
+        ' The first line is skipped as a header when FirstLineContainsColumnNames is set.
+        Return (From l In lines.Skip(If(parameters.FirstLineContainsColumnNames, 1, 0)) Select GetObjectFromLine(Of T)(l)).ToList()
     End Function
 
     ''' <summary>
@@ -68,7 +68,7 @@ Public Class Importer
         'split the line in its columns
         Dim values As String() = CType(line.Split(";"c), String())
 
-        For i As Integer = 0 To values.Length - 1
+        For i As Integer = 0 To Math.Min(values.Length, pis.Length) - 1
             Dim pi As PropertyInfo = pis(i)
             Dim value = values(i)
 
