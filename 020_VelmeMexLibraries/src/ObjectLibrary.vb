@@ -175,7 +175,10 @@ Partial Public MustInherit Class ObjectLibrary
             Dim readSchemaVersion As System.Version = library.ReadSchemaVersionFromFile
             If readSchemaVersion < library.CurrentSchemaVersion Then
                 'need to update/convert the library
-                library.UpdateSchema()
+                Dim updateErrors As String = ""
+                If Not library.UpdateSchema(updateErrors) Then
+                    Throw New Exception(updateErrors)
+                End If
             End If
 
             'convert successful or old version is the same as the new version
