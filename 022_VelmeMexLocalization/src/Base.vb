@@ -8,7 +8,7 @@ Public Class Base
     ''' </summary>
     Public Shared Function GetGreekMonthNameGeniki(month As Integer) As String
         Dim l As New Dictionary(Of Integer, String) From {
-                                       {1, "Ιανουρίου"},
+                                       {1, "Ιανουαρίου"},
                                        {2, "Φεβρουαρίου"},
                                        {3, "Μαρτίου"},
                                        {4, "Απριλίου"},
@@ -45,7 +45,7 @@ Public Class Base
         Dim l As New Dictionary(Of Integer, String)
         If language.ToLowerInvariant = "greek" Then
             l = New Dictionary(Of Integer, String) From {
-                                           {1, "21 Ιανουρίου"},
+                                           {1, "21 Ιανουαρίου"},
                                            {2, "21 Φεβρουαρίου"},
                                            {3, "21 Μαρτίου"},
                                            {4, "21 Απριλίου"},
