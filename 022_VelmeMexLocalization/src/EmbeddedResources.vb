@@ -28,7 +28,7 @@ Public Class EmbeddedResources
     ''' An empty language throws IndexOutOfRangeException at language(0).
     ''' </summary>
     Private Shared Function CapitalizeFirstCharacter(language As String) As String
-        Return language(0).ToString.ToUpper + language.Substring(1).ToLowerInvariant
+        Return language(0).ToString.ToUpperInvariant + language.Substring(1).ToLowerInvariant
     End Function
 
 End Class
