@@ -26,7 +26,7 @@ Public Class LocalizedStringsGrEn
         ' Unlike Add, this appends even when the key exists. Get still returns the first entry for
         ' that key.
         strings.Add(New StringResourceGrEn With {.Key = key, .Greek = greek, .English = english})
-        Return [Get](key, currentLanguage)
+        Return [Get](key)
     End Function
 
     Public Function [Get](key As String, ParamArray values() As Object) As String
