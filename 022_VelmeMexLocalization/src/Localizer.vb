@@ -21,6 +21,7 @@ Public Class Localizer
         ' Any "@" switches to positional replacement, where each value fills the next "@" from the
         ' left. For example, "@ of @" with 3 and 5 gives "3 of 5". Extra values are dropped, and a
         ' value containing "@" gets replaced by the value after it.
+        If template Is Nothing Then Return Nothing
         If template.Contains("@") Then Return CustomFormat(template, values)
         Try
             Return String.Format(template, values)
@@ -51,7 +52,8 @@ Public Class Localizer
     ''' </summary>
     Public Sub Localize(ParamArray controls As Control())
         For Each c In controls
-            c.Text = GetString(c.Name)
+            Dim text = GetString(c.Name)
+            If text IsNot Nothing Then c.Text = text
         Next
     End Sub
 
