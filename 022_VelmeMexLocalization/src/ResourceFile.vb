@@ -359,7 +359,7 @@ Public Class ResourceFile
         ' A missing file throws here, so this method returns a dictionary or fails; it never
         ' returns Nothing.
         If Not File.Exists(ResourceFolder) Then Throw New Exception("Resource file " & XMLFile & " not found!")
-        Dim rr As Resources.ResXResourceReader = New Resources.ResXResourceReader(ResourceFolder)
+        Using rr As Resources.ResXResourceReader = New Resources.ResXResourceReader(ResourceFolder)
         Dim dict = New Dictionary(Of String, String)
 
         Dim di As System.Collections.IDictionaryEnumerator = rr.GetEnumerator
@@ -371,6 +371,7 @@ Public Class ResourceFile
             dict.Add(de.Key.ToString, de.Value.ToString.Replace("<br>", System.Environment.NewLine))
         End While
         Return dict
+        End Using
     End Function
 
     Private Shared ReadOnly Property DevelopersCommonFolder() As String
