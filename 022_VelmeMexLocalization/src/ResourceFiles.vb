@@ -226,8 +226,8 @@ Public Class ResourceFiles
         Return result
     End Function
     ''' <summary>
-    ''' Each existing known-language file triggers a full folder search, so a matching file is
-    ''' added once per such file found.
+    ''' The first existing known-language file triggers a full folder search, so each matching
+    ''' file is added once.
     ''' </summary>
     Public Shared Function GetResxFiles_old(ByVal ResourceFileBaseName As String) As List(Of String)
         Dim Files As New List(Of String)
@@ -240,6 +240,7 @@ Public Class ResourceFiles
                 For Each f As FileInfo In foi
                     Files.Add(f.FullName)
                 Next
+                Exit For
             End If
         Next
         Return Files
@@ -304,7 +305,7 @@ Public Class ResourceFiles
             ' argument unchanged, so the "langres" prefix is dropped.
             Dim Strings As Dictionary(Of String, String) = GetStrings(file, False)
             If Not Translations.ContainsKey(language.ToLowerInvariant) Then
-                Translations.Add(language.ToLower, Strings)
+                Translations.Add(language.ToLowerInvariant, Strings)
             End If
         Next file
 
@@ -356,6 +357,7 @@ Public Class ResourceFiles
             d.Add(dic.Key.ToString, dic.Value.ToString.Replace("<br>", Environment.NewLine))
 
         Next
+        strings.Close()
 
         Return d
     End Function
