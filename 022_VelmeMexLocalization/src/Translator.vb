@@ -3,6 +3,7 @@ Imports System.Net
 Imports VelmeMex.StringFunctions
 Imports VelmeMex.TSystem
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' Sends text to the Translation API v2 over HTTP GET, one request per piece of text. Translating
@@ -15,9 +16,9 @@ Public Class Translator
 
 	Private Shadows Function tTranslate(StringToTranslate As String, fromLanguageCode As String, toLanguageCode As String) As String
 		Dim res As String = ""
-		' The text goes straight into the query string. Only spaces are encoded, and "&" is
-		' dropped because it would start a new parameter.
-		StringToTranslate = Replace(StringToTranslate, " ", "%20")
+		' The text is percent-encoded for the query string, so no "&" is left to start a
+		' new parameter.
+		StringToTranslate = Uri.EscapeDataString(StringToTranslate)
 		StringToTranslate = Replace(StringToTranslate, "&", "")
 
 		' This event gets the language names as passed in. TranslationFinished gets the codes
@@ -31,15 +32,18 @@ Public Class Translator
 
 		Try
 			Dim request As HttpWebRequest = CType(WebRequest.Create(New Uri(url)), HttpWebRequest)
-			Dim response As WebResponse = request.GetResponse()
-			Dim reader As New StreamReader(request.GetResponse().GetResponseStream())
-			Dim result As String = reader.ReadToEnd()
+			Dim result As String = ""
+			Using response As WebResponse = request.GetResponse()
+				Using reader As New StreamReader(response.GetResponseStream())
+					result = reader.ReadToEnd()
 
-			reader.Close()
+					reader.Close()
+				End Using
+			End Using
 
 			' The raw JSON is searched as text. Only the first translatedText value is taken, and
-			' its escape sequences are still in place.
-			res = GetSubString(result, """translatedText"": """, """")
+			' its escape sequences other than \" are still in place.
+			res = GetJsonStringValue(result, """translatedText"": """)
 			ReplaceTranslationCharacters(res)
 
 			RaiseEvent TranslationFinished(StringToTranslate, fromLanguageCode, toLanguageCode)
@@ -76,7 +80,7 @@ Public Class Translator
 
 		' With start 1 and no count, Replace handles every occurrence, ignoring case.
 		res = Replace(res, "\u003c", "<", 1, , CompareMethod.Text)
-		res = Replace(res, "br>", ">", 1, , CompareMethod.Text)
+		res = Regex.Replace(res, "(?<!<)br>", ">", RegexOptions.IgnoreCase)
 
 		Return res
 	End Function
@@ -104,6 +108,7 @@ Public Class Translator
 				Dim s As String = EngProp.GetValue(myObject, Nothing).ToString
 				Dim ExistingTranslation As String = PropInfo.GetValue(myObject, Nothing).ToString
 				Dim s2 As String = Translate(s, "English", LangCode)
+				If s2 = "" AndAlso s <> "" Then Continue For
 				PropInfo.SetValue(myObject, s2, Nothing)
 
 				res.Add(New Triple(Of String, String, String)(PropInfo.Name, ExistingTranslation, s2))
@@ -173,6 +178,22 @@ Public Class Translator
 		Dim Length As Integer = endPos - startPos
 		Dim res As String = s.Substring(startPos - 1, Length)
 		Return res
+	End Function
+
+	Private Function GetJsonStringValue(s As String, FromText As String) As String
+		Dim startPos As Integer = s.IndexOf(FromText, StringComparison.OrdinalIgnoreCase)
+		If startPos < 0 Then Return ""
+		Dim sb As New System.Text.StringBuilder()
+		Dim i As Integer = startPos + FromText.Length
+		While i < s.Length AndAlso s(i) <> """"c
+			If s(i) = "\"c AndAlso i + 1 < s.Length Then
+				If s(i + 1) <> """"c Then sb.Append(s(i))
+				i += 1
+			End If
+			sb.Append(s(i))
+			i += 1
+		End While
+		Return sb.ToString()
 	End Function
 
 	Private Function GetGoogleLanguageCode(Language As String) As String
