@@ -30,6 +30,7 @@ Partial Public Class Command
     Public Sub New(description As String)
 
         Me.Description = description
+        _timestamp = Date.Now
     End Sub
 
 
@@ -45,6 +46,7 @@ Partial Public Class Command
         ' The same action is wrapped to ignore the parameter, so do, undo and redo all run it.
         Me.AfterUndoOrRedo = Sub(o) afterDoUndoRedoAction()
         Me.Changes.AddRange(changes)
+        _timestamp = Date.Now
     End Sub
 
     Public Sub New(Changes As List(Of UndoableChange),
