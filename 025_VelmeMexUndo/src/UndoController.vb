@@ -22,6 +22,7 @@ Public Class UndoController
 #Region " Properties "
     Private _Commands As New List(Of Command)
 	Private lChangeByCode As Boolean = False
+	Private _ToolTips As New List(Of ToolTip)
 
 	Private _Localized_UndoFieldName As String
 	Private _Localized_Restore As String
@@ -203,10 +204,15 @@ Public Class UndoController
 	''' Creates one new ToolTip per change that has a control, shown for 2000 ms.
 	''' </summary>
 	Private Sub ShowToolTip(act As Command, FromUndo As Boolean)
+		For Each t As ToolTip In _ToolTips
+			t.Dispose()
+		Next
+		_ToolTips.Clear()
 		For Each c As UndoableChange In act.Changes
 			If c.XControl Is Nothing Then Continue For
 			If c.XControl.Control Is Nothing Then Continue For
 			Dim lToolTip As New ToolTip
+			_ToolTips.Add(lToolTip)
 			lToolTip.Active = True
 			lToolTip.ToolTipIcon = ToolTipIcon.Info
 			lToolTip.ToolTipTitle = c.XControl.Control.Name
