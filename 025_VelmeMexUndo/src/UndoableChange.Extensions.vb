@@ -11,8 +11,8 @@ Public Module UndoableChangeExtensions
         If la.Count <> lb.Count Then Return False
 
         For i = 0 To la.Count - 1
-            ' Elements go through the object comparison, so each pair must be the same instance.
-            If Not Compare(la(i), lb(i)) Then Return False
+            ' Elements go through the change comparison, so each pair must describe the same change.
+            If Not CompareTo(la(i), lb(i)) Then Return False
         Next
 
         Return True
