@@ -177,6 +177,7 @@ Public Class ImageStrip
         ' With RemoveExisting True, picBox must already be a key in _Tooltips, which holds
         ' every box this strip created; otherwise the lookup throws.
         If RemoveExisting Then Me.RemoveTooltip(picBox)
+        If Me._Tooltips.ContainsKey(picBox) Then Me._Tooltips(picBox).Dispose()
         Me._Tooltips(picBox) = AddToolTipI(picBox, ToolTipCaption, AutoPopDelay, InitialDelay, ReshowDelay, Active, ShowAlways)
 
     End Sub
