@@ -32,9 +32,9 @@ Public MustInherit Class LazyTreeView
             state.SetTo(Me)
         End If
 
-        ' When nothing is selected after the reload, the first root node is used. An empty tree
-        ' leaves the selection Nothing.
-        If Me.SelectedNode Is Nothing AndAlso Me.Nodes.Count > 0 Then
+        ' When nothing is selected after the reload and selectedTheFirstNodeIfNoneIsSelected is set,
+        ' the first root node is used. An empty tree leaves the selection Nothing.
+        If selectedTheFirstNodeIfNoneIsSelected AndAlso Me.SelectedNode Is Nothing AndAlso Me.Nodes.Count > 0 Then
             Me.SelectedNode = Me.Nodes(0)
         End If
 
@@ -45,6 +45,7 @@ Public MustInherit Class LazyTreeView
         ' Initialize runs on every request.
         Dim p = panels.SingleOrDefault(Function(panel) panel.GetType Is panelLazyLoader.PanelType)
         If p Is Nothing Then
+            If panelLazyLoader.Create Is Nothing Then Return Nothing
             p = panelLazyLoader.Create()
             postCreateAction(p)
             panels.Add(p)
