@@ -48,7 +48,7 @@ Public Class ToolbarObjectNavigator
       Me.Enabled = True
       ' The position is shown 1-based: index 2 of 5 items reads "3 / 5".
       tlblNofM.Text = indx + 1 & " / " & _boundItems.Count
-      tblText.Text = CurrentItem.ToString
+      tblText.Text = If(CurrentItem Is Nothing, "", CurrentItem.ToString)
     Else
       ' Disabling the whole control also disables every button for an empty or missing list.
       Me.Enabled = False
