@@ -1,5 +1,7 @@
 Public Class Tooltip
 
+    Private Shared ReadOnly tt As New System.Windows.Forms.ToolTip()
+
     ''' <summary>
     ''' Sets the given text as the tooltip of the given control.
     ''' </summary>
@@ -7,8 +9,7 @@ Public Class Tooltip
     ''' <param name="text">The text of the tooltip.</param>
     Public Shared Sub SetTooltip(control As Control, text As String)
 
-        ' Each call creates a separate ToolTip component instead of reusing one.
-        Dim tt As New System.Windows.Forms.ToolTip()
+        ' All calls reuse one shared ToolTip component.
         tt.SetToolTip(control, text)
 
     End Sub
