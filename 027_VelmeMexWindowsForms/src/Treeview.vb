@@ -247,6 +247,7 @@ Public Class Treeview
             Else
                 nTree = ParentNode.Nodes.Add(dr(NameField).ToString(), dr(TextField).ToString())
             End If
+            If dt.Columns.Contains(ImageFieldName) AndAlso Not IsDBNull(dr(ImageFieldName)) Then nTree.ImageIndex = CInt(dr(ImageFieldName))
 
             LoadTree(Tree, dt, TextField, NameField, ParentNameField, ExpandedField, ImageFieldName, nTree)
         Next
@@ -286,7 +287,7 @@ Public Class Treeview
             Dim Name As String = dr("Name").ToString()
 
             Dim n As TreeNode = GetTreeNode(Name, Tree.Nodes)
-            n.Expand()
+            If n IsNot Nothing Then n.Expand()
 
         Next
 
@@ -428,10 +429,10 @@ Public Class Treeview
 
         For Each part As String In parts
             If part.ToLowerInvariant().StartsWith(sIDPrefix.ToLowerInvariant()) Then
-                ' The prefix test ignores case but Replace does not. Prefix "id" against part
-                ' "ID5" leaves "ID5", TryParse fails and 0 comes back. A matching part that will
-                ' not parse also gives 0; -1 means no part matched.
-                Int64.TryParse(part.Replace(sIDPrefix, ""), result)
+                ' The prefix test ignores case, and the prefix is cut by length, so prefix "id"
+                ' against part "ID5" gives 5. A matching part that will not parse gives 0; -1
+                ' means no part matched.
+                Int64.TryParse(part.Substring(sIDPrefix.Length), result)
                 Return result
             End If
         Next
@@ -530,7 +531,7 @@ Public Class Treeview
         ' See if there are any nodes with our search name
         Dim sName As String = ""
         If Node IsNot Nothing Then sName = Node.Name
-        Dim n As TreeNode() = Tree.Nodes.Find(sName, True)
+        Dim n As TreeNode() = If(String.IsNullOrEmpty(sName), New TreeNode() {}, Tree.Nodes.Find(sName, True))
 
         ' If it was found, select it, otherwise select the first node in root
         If n.Length > 0 Then
