@@ -96,9 +96,9 @@ Public Class Util
     ''' </summary>
     Public Shared Sub Wait(WaitSeconds As Double)
 
-        Dim Now As Double = DateAndTime.Timer
+        Dim waitWatch As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
 
-        While DateAndTime.Timer < (Now + WaitSeconds)
+        While waitWatch.Elapsed.TotalSeconds < WaitSeconds
             Application.DoEvents()
         End While
     End Sub
