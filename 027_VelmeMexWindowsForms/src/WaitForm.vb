@@ -134,8 +134,8 @@ Public Class WaitForm
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Dim sImageFilename As String
-        ' Frames load as wait1.png to wait12.png, without the Common folder the constructor uses.
-        sImageFilename = "wait" & _WaitNo & ".png"
+        ' Frames load as wait1.png to wait12.png, from the Common folder the constructor uses.
+        sImageFilename = "Common\wait" & _WaitNo & ".png"
         pic.Image = VelmeMex.Imaging.Utils.GetImage(sImageFilename)
         pic.Refresh()
         _WaitNo += 1
