@@ -119,6 +119,7 @@ Public Class frmSelectFromList
         ' preview panel.
         Me.splitTree.Panel2Collapsed = False
         Me.Size = SizeLarge
+        _FormSize = FormSizes.SizeLarge
     End Sub
 
     Private Sub LoadTreeImages(node As TreeNode)
@@ -128,10 +129,10 @@ Public Class frmSelectFromList
             If bmp IsNot Nothing Then
                 Tree.ImageList.Images.Add(node.ImageKey, bmp)
             End If
-            For Each subNode As TreeNode In node.Nodes
-                LoadTreeImages(subNode)
-            Next subNode
         End If
+        For Each subNode As TreeNode In node.Nodes
+            LoadTreeImages(subNode)
+        Next subNode
     End Sub
     Private Sub Tree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles Tree.AfterSelect
         ' Combo-item tags are not ListItem, so in that mode the preview keeps its last content.
@@ -202,7 +203,7 @@ Public Class frmSelectFromList
         For Each node As TreeNode In Treeview.GetAllNodes(Tree)
             ' ListItem does not override Equals, so only the same ListItem instances match, not
             ' equal copies.
-            If ItemsToSelect.Contains(node.Tag) Then
+            If TypeOf node.Tag Is ListItem AndAlso ItemsToSelect.Contains(node.Tag) Then
                 node.Checked = True
                 Tree.SelectedNode = node
                 ' In single-select mode the first match wins and the rest are left unchecked.
@@ -243,9 +244,9 @@ Public Class frmSelectFromList
         Get
             Dim selected As List(Of ComboBoxIDItem) = New List(Of ComboBoxIDItem)
             If _multiSelect Then
-                ' Only top-level nodes are scanned here, while SelectedItems and SelectedNodes use
-                ' GetAllCheckedNodes, so checked child nodes are not returned by this property.
-                For Each node As TreeNode In Tree.Nodes
+                ' Checked nodes at every level are scanned, as in SelectedItems and SelectedNodes,
+                ' which also use GetAllCheckedNodes.
+                For Each node As TreeNode In Treeview.GetAllCheckedNodes(Tree)
                     If node.Checked Then
                         ' Combo-item mode stores ComboBoxIDItem tags; ListItem tags are converted,
                         ' and any other tag is skipped.
@@ -408,6 +409,7 @@ Public Class frmSelectFromList
 
             MsgBox(msg)
         End If
+        list.Dispose()
     End Sub
 
 End Class
