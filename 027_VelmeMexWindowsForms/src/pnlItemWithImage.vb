@@ -8,6 +8,7 @@ Public Class pnlItemWithImage
     Property CheckOnDoubleClick As Boolean
     Private _BorderWidth As Integer = 1
     Private _Initialiezed As Boolean = False
+    Private _HasLabel As Boolean = True
     Public Event CheckedChanged(ByVal sender As Object, ByVal IsChecked As Boolean, ByVal Obj As Object)
     Public Event ItemMouseDown(ByVal sender As Object, e As MouseEventArgs, ByVal IsOnCheck As Boolean)
     Public Event ItemClick(ByVal sender As Object, e As EventArgs, ByVal IsOnCheck As Boolean)
@@ -84,17 +85,18 @@ Public Class pnlItemWithImage
 
     Property HasLabel As Boolean
         Get
-            Return Label.Visible
+            Return _HasLabel
         End Get
         Set(value As Boolean)
             ' With the designer layout, the picture is 120 high and the label 40. Hiding the label
             ' grows the picture to 160, and showing it again shrinks it back to 120.
-            If value And Not Label.Visible Then
+            If value And Not _HasLabel Then
                 PictureBox.Height -= Label.Height
-            ElseIf Not value And Label.Visible Then
+            ElseIf Not value And _HasLabel Then
                 PictureBox.Height += Label.Height
             End If
             Label.Visible = value
+            _HasLabel = value
         End Set
     End Property
 
