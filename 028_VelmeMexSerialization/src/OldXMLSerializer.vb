@@ -463,7 +463,7 @@ Public Class OldXMLSerializer
 
         Try
             Do
-                xr.Read()
+                If Not xr.Read() Then Exit Do
             Loop Until xr.NodeType = XmlNodeType.Element AndAlso Not xr.IsEmptyElement
             If xr.HasAttributes Then
                 Dim t As String = xr.GetAttribute("type")
@@ -532,7 +532,7 @@ Public Class OldXMLSerializer
                 ' Consumes the root start tag, so the field loop starts inside the root.
                 xr.ReadStartElement(objName)
             End If
-            XMLToObject(obj, obj.GetType.Name, xr)
+            XMLToObject(obj, If(skipToElement.Length > 0, skipToElement, obj.GetType.Name), xr)
         Catch e As Exception
             If xr IsNot Nothing Then xr.Close()
             Throw New XMLDeserializeException(e.Message)
@@ -541,6 +541,7 @@ Public Class OldXMLSerializer
         ' obj's guid must not also belong to a nested object.
         If _parsedObjects.ContainsKey(obj.guid) Then
             Dim msg = "Guid: " & obj.guid.ToString & " already parsed for object: " & obj.GetType.Name
+            xr.Close()
             Throw New XMLDeserializeException(msg)
         Else
             _parsedObjects.Add(obj.guid, obj)
@@ -856,6 +857,10 @@ Public Class OldXMLSerializer
                                     End If
                                 End If
 
+                                If TypeOf isType Is TLString Then
+                                    DirectCast(isType, TLString).Language = xr.GetAttribute("language")
+                                End If
+
                                 Dim value As Object = ParseValue(xr.ReadElementContentAsString, isType.SerializedValue.GetType)
 
                                 If value IsNot Nothing Then
@@ -945,6 +950,10 @@ Public Class OldXMLSerializer
         Try
             If Type Is GetType(Byte()) Then
                 Return Convert.FromBase64String(Value.ToString())
+            End If
+
+            If Type.IsEnum Then
+                Return [Enum].Parse(Type, Value.ToString())
             End If
 
             Dim o As Object = Convert.ChangeType(Value, Type, CultureInfo.InvariantCulture)
