@@ -45,20 +45,25 @@ Public Class SerializationMigrationTester
     Dim oldSerializer As New OldXMLSerializer
 
     Dim oldFilename As String = System.IO.Path.GetTempFileName
-    oldSerializer.ObjectToXML(oldFilename, obj)
-    Dim s As New XMLSerializer
     Dim newFilename = System.IO.Path.GetTempFileName
-    XMLSerializer.SerializeToXml(obj, newFilename)
+    Try
+      oldSerializer.ObjectToXML(oldFilename, obj)
+      Dim s As New XMLSerializer
+      XMLSerializer.SerializeToXml(obj, newFilename)
 
-    Dim d As New XMLDeserializer
+      Dim d As New XMLDeserializer
 
-    Dim newObj = d.DeserializeFromXml(newFilename)
-    ' Overwrites the first new output, so the comparison covers the round trip and not just direct
-    ' serialization.
-    XMLSerializer.SerializeToXml(newObj, newFilename)
+      Dim newObj = d.DeserializeFromXml(newFilename)
+      ' Overwrites the first new output, so the comparison covers the round trip and not just direct
+      ' serialization.
+      XMLSerializer.SerializeToXml(newObj, newFilename)
 
-    Dim comp As New TSystem.Xml.Comparison(oldFilename, newFilename)
-    Assert.IsTrue(comp.AreIdentical)
+      Dim comp As New TSystem.Xml.Comparison(oldFilename, newFilename)
+      Assert.IsTrue(comp.AreIdentical)
+    Finally
+      File.Delete(oldFilename)
+      File.Delete(newFilename)
+    End Try
 
   End Sub
 
