@@ -112,9 +112,11 @@ Friend Class TypeHandler
     Private Function GetGenericTypeFullyQualifiedName(typeName As String) As String
         Dim outerTypeName As String = GetGenericOuterTypeName(typeName)
         Dim outerAssembly As System.Reflection.Assembly = GetAssembly(outerTypeName)
+        If outerAssembly Is Nothing Then Return typeName
         Dim outerAssemblyFullName As String = outerAssembly.FullName
         Dim innerTypeName As String = GetGenericInnerTypeName(typeName)
         Dim innerAssembly As System.Reflection.Assembly = GetAssembly(innerTypeName)
+        If innerAssembly Is Nothing Then Return typeName
         Dim innerAssemblyFullName As String = innerAssembly.FullName
         ' Gives "Outer`1[[Inner, InnerAsm, Version=...]], OuterAsm, Version=...".
         Dim generichFullName As String = $"{outerTypeName}`1[[{innerTypeName}, {innerAssemblyFullName}]], {outerAssemblyFullName}"
@@ -126,6 +128,8 @@ Friend Class TypeHandler
         ' One trailing segment is dropped per pass. "VelmeMex.A.B.Item" tries "VelmeMex.A.B",
         ' then "VelmeMex.A", until a loaded assembly has that name.
         Do While assembly Is Nothing
+            ' No loaded assembly is named after any prefix; the type is then not found.
+            If typeName.Contains(".") = False Then Return Nothing
             typeName = GetAssemblyName(typeName)
             assembly = AppDomain.CurrentDomain.GetAssemblies.FirstOrDefault(Function(a) a.GetName().Name = typeName)
         Loop
@@ -139,8 +143,8 @@ Friend Class TypeHandler
 
     Private Shared Sub LoadAllVelmeMexAssembliesFromFolder(folder As String)
         Dim dirInfo = New IO.DirectoryInfo(folder)
-        ' Files whose path contains "Serialization" are not loaded.
-        Dim fileInfos As List(Of IO.FileInfo) = (dirInfo.GetFiles("VelmeMex.*.dll")).Where(Function(f) f.FullName.Contains("Serialization") = False).ToList
+        ' Files whose name contains "Serialization" are not loaded.
+        Dim fileInfos As List(Of IO.FileInfo) = (dirInfo.GetFiles("VelmeMex.*.dll")).Where(Function(f) f.Name.Contains("Serialization") = False).ToList
         fileInfos.ForEach(Sub(f) System.Reflection.Assembly.LoadFile(f.FullName))
         ' The cache is rebuilt from all loaded assemblies, which replaces generic types cached
         ' earlier.
