@@ -83,10 +83,13 @@ Public Class XMLDeserializer
     ''' objectReferences should use guids as keys and the referenced objects as values </summary>
     Public Function DeserializeAsList(Of T As ISerializable)(text As String, Optional objectReferences As Dictionary(Of String, ISerializable) = Nothing) As IList(Of T)
         throwOnDuplicateGuid = False
-        ' The TList is the root object that the top-level SerializedList element is read into.
-        Dim result = CType(Deserialize(CreateXmlReader(New StringReader(text)), New TList(Of T), objectReferences), IList(Of T))
-        throwOnDuplicateGuid = True
-        Return result
+        Try
+            ' The TList is the root object that the top-level SerializedList element is read into.
+            Dim result = CType(Deserialize(CreateXmlReader(New StringReader(text)), New TList(Of T), objectReferences), IList(Of T))
+            Return result
+        Finally
+            throwOnDuplicateGuid = True
+        End Try
     End Function
 
     Private Shared Function CreateXmlReader(input As TextReader) As XmlTextReader
@@ -473,13 +476,14 @@ Public Class XMLDeserializer
         Else
             Try
                 Dim deserializer = New XMLDeserializer(Nothing, True)
-                ' Recorded before loading, so a failed load leaves both an Ok entry and a
-                ' FailedDeleted entry.
-                LoadSettingsResult.results.Add(LoadSettingsResult.Ok(filename))
                 Dim bs = deserializer.DeserializeFromXml(filename)
                 ' A file holding another type fails the cast and is handled as a failed load.
-                If bs IsNot Nothing Then Return CType(bs, T)
-                Return Activator.CreateInstance(Of T)()   ' nothing was deserialized, create default object, and return it.
+                ' If nothing was deserialized, a default object is created and returned.
+                Dim loaded As T = If(bs IsNot Nothing, CType(bs, T), Activator.CreateInstance(Of T)())
+                ' Recorded only after a successful load, so a failed load leaves only a
+                ' FailedDeleted entry.
+                LoadSettingsResult.results.Add(LoadSettingsResult.Ok(filename))
+                Return loaded
             Catch ex As Exception
                 ' "App.config" is backed up as "App.config_backup_of_failed". Only the latest
                 ' failed file is kept.
