@@ -26,12 +26,15 @@ Public Class XMLSerializer
         _writtenObjects = New HashSet(Of String)
 
         writer = XmlWriter.Create(fileName, New XmlWriterSettings() With {.Indent = True})
-        ' Passing True writes standalone="yes", which IsVelmeMexSerialized requires on the
-        ' first line.
-        writer.WriteStartDocument(True)
-        WriteSerializableObject(rootObject)
-        writer.WriteEndDocument()
-        writer.Close()
+        Try
+            ' Passing True writes standalone="yes", which IsVelmeMexSerialized requires on the
+            ' first line.
+            writer.WriteStartDocument(True)
+            WriteSerializableObject(rootObject)
+            writer.WriteEndDocument()
+        Finally
+            writer.Close()
+        End Try
         ' Always True. Write errors surface as exceptions.
         Return True
     End Function
