@@ -58,13 +58,15 @@ Public Class XMLUtil
             Do
                 ' Skips the declaration, comments and whitespace up to the first non-empty
                 ' element, which is the root.
-                xr.Read()
+                If Not xr.Read() Then Return matches
             Loop While Not xr.NodeType = XmlNodeType.Element OrElse xr.IsEmptyElement
 
             tempNodes = New List(Of String)
+            Dim skipRead As Boolean = False
             ' Stops reading once every requested path has been found, so later duplicates of a
             ' found path are not reached.
-            While xr.Read() And sizeOfTempPath > 0
+            While (skipRead OrElse xr.Read()) And sizeOfTempPath > 0
+                skipRead = False
                 Select Case xr.NodeType
                     Case XmlNodeType.Element
                         ' Empty elements are not pushed because they raise no EndElement to pop
@@ -84,6 +86,8 @@ Public Class XMLUtil
                                 ' EndElement arrives for it. The name is popped here instead, or
                                 ' every later path would carry a stale segment.
                                 matches.Add(xmlPaths(idx), xr.ReadInnerXml)
+                                tempPaths(idx) = Nothing
+                                skipRead = True
                                 sizeOfTempPath -= 1
                                 If tempNodes.Count() > 0 Then tempNodes.RemoveAt(tempNodes.Count() - 1)
                             End If
@@ -132,13 +136,14 @@ Public Class XMLUtil
 
             'Read the root
             Do
-                xr.Read()
+                If Not xr.Read() Then Return matches
             Loop While Not xr.NodeType = XmlNodeType.Element OrElse xr.IsEmptyElement
 
             tempNodes = New List(Of String)
+            Dim skipRead As Boolean = False
             ' The whole file is read, so every element on a path is collected in document order.
-            While xr.Read()
-
+            While skipRead OrElse xr.Read()
+                skipRead = False
                 Select Case xr.NodeType
                     Case XmlNodeType.Element
                         If Not xr.IsEmptyElement Then
@@ -151,6 +156,7 @@ Public Class XMLUtil
                                 ' Keys are the caller's original strings, not the trimmed,
                                 ' lower-cased forms.
                                 matches.Item(xmlPaths(idx)).Add(xr.ReadInnerXml)
+                                skipRead = True
                                 If tempNodes.Count() > 0 Then tempNodes.RemoveAt(tempNodes.Count() - 1)
                             End If
                         End If
