@@ -28,6 +28,8 @@ Public Class XmlLine
             End While
         End If
 
+        _contents = reader.Name
+
         ' The first check that gives a type other than Unknown wins. Whitespace and end tags are
         ' settled by node type before any check that peeks the stack.
         If InitializeLineTypeFromNodeType() OrElse InitializeFromNodeContents() OrElse InitializeFromTargetObject() Then
