@@ -28,10 +28,15 @@ Public Class frmEditEngineer
 
     Private Sub Cancel_Button_Click(sender As Object, e As EventArgs) Handles Cancel_Button.Click
         DialogResult = DialogResult.Cancel
-        ' Reverts every change recorded from the panel so that Cancel, or Escape, discards the
-        ' edits.
-        undoController.UndoAll()
         Me.Close()
+    End Sub
+
+    Private Sub frmEditEngineer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Reverts every change recorded from the panel so that Cancel, Escape or the close box
+        ' discards the edits.
+        If DialogResult <> DialogResult.OK Then
+            undoController.UndoAll()
+        End If
     End Sub
 
     ''' <summary>
