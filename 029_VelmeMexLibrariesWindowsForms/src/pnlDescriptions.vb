@@ -236,13 +236,18 @@ Public Class pnlDescriptions
     Public Shared Function SelectLibDescriptionFromDialog(CategoriesToShow As List(Of Libraries.Descriptions.CategorySelectors), Optional Title As String = "") As Libraries.Description
         Dim pnl = New pnlDescriptions(CategoriesToShow, False)
         Dim LibBrowse = New Applications.WindowsForms.frmGenericDialog(Title, "common\LibraryBrowse16.png", pnl, Applications.Application.Current.Language)
-        If LibBrowse.ShowDialog = DialogResult.OK Then
-            ' This returns the description in the active row when OK is pressed, or Nothing if no
-            ' description row is active.
-            Return pnl.SelectedDescription
-        Else
-            Return Nothing
-        End If
+        Try
+            If LibBrowse.ShowDialog = DialogResult.OK Then
+                ' This returns the description in the active row when OK is pressed, or Nothing if no
+                ' description row is active.
+                Return pnl.SelectedDescription
+            Else
+                Return Nothing
+            End If
+        Finally
+            LibBrowse.Dispose()
+            pnl.Dispose()
+        End Try
     End Function
     Private Sub _xDescriptions_ChangedData(sender As XControl, cmd As Command) Handles _xDescriptions.ChangedData
         RaiseEvent DataChanged(cmd, sender)
