@@ -199,6 +199,7 @@ Public Class pnlEngineers
 		ToolSet.GetTool("AddEngineerFromLibrary").Enabled = _PanelMode = PanelMode.Project AndAlso _
 		 _lib IsNot Nothing AndAlso ((_lib.Engineers).Count > 0)
 		ToolSet.GetTool("AddEngineerToLibrary").Tooltip = Me.Strings("AddEngineerToLibrary")
+		ToolSet.GetTool("RemoveEngineer").Tooltip = Me.Strings("RemoveEngineerTip")
 		ToolSet.GetTool("NewEngineer").Enabled = True
 
 		cmnuDelete.Visible = False
@@ -209,6 +210,7 @@ Public Class pnlEngineers
 		If SelectedEngineers.Count = 0 Then
 			' With nothing selected, only NewEngineer and possibly AddEngineerFromLibrary stay
 			' enabled.
+			RaiseEvent UpdateVisualisedToolset(ToolSet.Ribbon, False)
 			Exit Sub
 		ElseIf SelectedEngineers.Count = 1 Then 'Αν μόνο μια σειρά είναι επιλεγμένη
 			Dim eng As Engineer = SelectedEngineers.Item(0)
