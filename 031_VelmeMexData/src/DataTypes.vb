@@ -24,7 +24,7 @@ Public Class DataTypes
         Select Case sType.ToLowerInvariant()
             Case "string", "varchar", "nvarchar", "text", "ntext", "longtext"
                 Return sValue
-            Case "int", "smallint", "tinyint", "bigint"
+            Case "int", "smallint", "tinyint", "bigint", "system.int32"
                 ' CInt rounds fractions to even and throws outside the Int32 range, even for
                 ' bigint.
                 Return CInt(sValue)
