@@ -102,7 +102,7 @@ Public Class Datatables
     Public Shared Function GetFilterString(DataTable As DataTable, ParamArray Parameters() As Object) As String
         Dim filter As String = ""
         For i As Integer = 0 To Parameters.Length - 1
-            filter &= DataTable.PrimaryKey(i).ColumnName & " = '" & Parameters(i).ToString & "'"
+            filter &= DataTable.PrimaryKey(i).ColumnName & " = '" & Parameters(i).ToString.Replace("'", "''") & "'"
             If i <> Parameters.Length - 1 Then
                 filter &= " AND "
             End If
@@ -117,7 +117,7 @@ Public Class Datatables
         Dim whereexpressions As New List(Of String)
         For Each c As DataColumn In dr.Table.PrimaryKey
             If c.DataType Is GetType(String) Then
-                whereexpressions.Add(c.ColumnName.ToString & "='" & dr(c.ColumnName).ToString & "'")
+                whereexpressions.Add(c.ColumnName.ToString & "='" & dr(c.ColumnName).ToString.Replace("'", "''") & "'")
             Else
                 whereexpressions.Add(c.ColumnName.ToString & "=" & dr(c.ColumnName).ToString)
             End If
