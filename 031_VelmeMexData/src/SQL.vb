@@ -51,6 +51,7 @@ Public Class SQL
     End Function
     Public Shared Function SQLStringValue(value As Object, datatype As Type) As String
         Dim rValue As String = ""
+        If TypeOf (value) Is DBNull Then Return "NULL"
         Select Case True
             Case datatype Is GetType(String)
                 rValue = "'" & ReplaceBadCharacters(value.ToString) & "'"
@@ -79,7 +80,7 @@ Public Class SQL
         If WithTime Then
             sFormat += " HH" & TimeDelimeter & "mm" & TimeDelimeter & "ss"
         End If
-        Dim sRet As String = d.ToString(sFormat)
+        Dim sRet As String = d.ToString(sFormat, CultureInfo.InvariantCulture)
         If WithQuotes Then
             sRet = "'" + sRet + "'"
         End If
@@ -96,9 +97,9 @@ Public Class SQL
             If sv = "" Then
                 lvalues.Add("''")
             Else
-                If Not sv.StartsWith("'") Then sv = "'" & sv
-                If Not sv.EndsWith("'") Then sv = sv & "'"
-                lvalues.Add(sv)
+                If sv.StartsWith("'") Then sv = sv.Substring(1)
+                If sv.EndsWith("'") Then sv = sv.Substring(0, sv.Length - 1)
+                lvalues.Add("'" & ReplaceBadCharacters(sv) & "'")
             End If
         Next
         Dim rValue As String = "INSERT INTO " & TableName & " VALUES (" & Concat(lvalues, ",") & ")"
@@ -138,8 +139,7 @@ Public Class SQL
                 NewValue = MySQLDate(CDate(NewValue))
             End If
             If cln.DataType Is GetType(Double) Or cln.DataType Is GetType(Single) Or cln.DataType Is GetType(Decimal) Then
-                NewValue = Replace(NewValue, ".", "")
-                NewValue = Replace(NewValue, ",", ".")
+                NewValue = SQLStringValue(drNew(cln), cln.DataType)
             End If
             lSetValueStrings.Add(cln.ColumnName & "=" & NewValue)
         Next
@@ -225,7 +225,7 @@ Public Class SQL
         Dim lUpdates As New List(Of String)
         'INSERTS, UPDATES
         For Each drNew As DataRow In dtNewState.Rows
-            Dim sFilter As String = GetRowIDFilterString(drNew, IDFields)
+            Dim sFilter As String = GetRowSelectFilterString(drNew, IDFields)
             Dim drOld As DataRow = GetDataRow(dtOldState, sFilter)
             Dim bInsert As Boolean = drOld Is Nothing
             If bInsert Then
@@ -242,7 +242,7 @@ Public Class SQL
         If Deletes AndAlso dtOldState IsNot Nothing Then
             For Each drOld As DataRow In dtOldState.Rows
                 Dim sFilter As String = GetRowIDFilterString(drOld, IDFields)
-                Dim drNew As DataRow = GetDataRow(dtNewState, sFilter)
+                Dim drNew As DataRow = GetDataRow(dtNewState, GetRowSelectFilterString(drOld, IDFields))
                 If drNew Is Nothing Then
                     lDeleteFilters.Add("(" & sFilter & ")")
                 End If
@@ -260,6 +260,18 @@ Public Class SQL
         End If
         lStatements.AddRange(lUpdates)
         Return lStatements
+    End Function
+    Private Shared Function GetRowSelectFilterString(dr As DataRow, IDFields As String()) As String
+        Dim lStringElements As New List(Of String)
+        For Each f As String In IDFields
+            Dim col As DataColumn = dr.Table.Columns(f)
+            If col.DataType Is GetType(String) AndAlso Not TypeOf dr(f) Is DBNull Then
+                lStringElements.Add(f & "='" & dr(f).ToString.Replace("'", "''") & "'")
+            Else
+                lStringElements.Add(f & "=" & SQLStringValue(dr(f), col.DataType))
+            End If
+        Next
+        Return Concat(lStringElements, " AND ")
     End Function
     Private Shared Function GetDataRow(table As DataTable, Filter As String, Optional IcludeDeleted As Boolean = False) As DataRow
         If table Is Nothing Then Return Nothing
@@ -479,7 +491,7 @@ Public Class SQL
         If t Is GetType(Single) Then Return "REAL"
         If t Is GetType(Double) Then Return "FLOAT"
         If t Is GetType(Decimal) Then Return "DECIMAL"
-        If t Is GetType(Date) Then Return "DATE"
+        If t Is GetType(Date) Then Return "DATETIME"
         If t Is GetType(DateTime) Then Return "DATETIME"
         If t Is GetType(Guid) Then Return "VARCHAR(40)"
         Return ""
@@ -506,6 +518,7 @@ Public Class SQL
         Return sRet
     End Function
     Private Shared Function Concat(Of t)(ByVal Values As List(Of t), ByVal ConcatChar As String) As String
+        If Values.Count = 0 Then Return ""
         Dim sret As New StringBuilder
         For i = 0 To Values.Count - 2
             sret.Append(Values(i).ToString & ConcatChar)
