@@ -72,6 +72,7 @@ End Class
        Public Function BuildTable(Optional rowFilter As Predicate(Of DataRow) = Nothing) As DataTable
            Me.rowFilter = rowFilter
            _table = New DataTable
+           dataGroup = Nothing
            If input Is Nothing Then Return _table
            Dim lines As String() = input.Split(lineDelimeter)
            For Each line In lines
