@@ -43,7 +43,7 @@ Namespace DataTypes
             Dim ret As Double = 0
             ' Every "m" and "f" is removed, not only the suffix. If parsing fails, TryParse leaves
             ' ret at 0, so bad text loads as 0 instead of throwing.
-            Double.TryParse(value.Replace("m", "").Replace("f", ""), NumberStyles.Number, CultureInfo.InvariantCulture, ret)
+            Double.TryParse(value.Replace("m", "").Replace("f", ""), NumberStyles.Number Or NumberStyles.AllowExponent, CultureInfo.InvariantCulture, ret)
             Return ret
         End Function
         Private Function getUnitSuffix() As String
@@ -243,7 +243,7 @@ Namespace DataTypes
             ' nothing.
             Me.Unit = unit
             ViewUnit = unit
-            Me.Values.AddRange(values)
+            If values IsNot Nothing Then Me.Values.AddRange(values)
             SchemaInfo = SchemaInfo.GetSchemaInfo(0, symbol, Format, oldFieldName:=oldFieldName, Comments:=Comments, Category:=Category)
         End Sub
 
