@@ -82,7 +82,9 @@ Public Class Url
             ' throw a FormatException.
             Dim imgBuffer() As Byte = Convert.FromBase64String(_ThumbString.Value)
             Dim ms As New System.IO.MemoryStream(imgBuffer)
-            Dim img As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+            Dim src As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+            Dim img As System.Drawing.Image = New System.Drawing.Bitmap(src)
+            src.Dispose()
             ms.Close()
             Return img
         End Get
