@@ -221,7 +221,7 @@ Public Class HatchPattern
             rb.InsertionPoint = New VectorDraw.Geometry.gPoint(-0.1 * vdRectWidth, -0.1 * vdRectHeight)
             rb.Width = 1.2 * vdRectWidth
             rb.Height = 1.2 * vdRectHeight
-            rb.PenColor.SystemColor = Color.White
+            rb.PenColor.SystemColor = BorderColor
             TempDoc.Model.Entities.AddItem(rb)
         End If
         TempDoc.Model.Entities.AddItem(r)
@@ -244,7 +244,9 @@ Public Class HatchPattern
     Private Shared Function GetImage(filename As String) As Image
         Dim img As Image
         Dim FS As New IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
-        img = Image.FromStream(FS)
+        Using src As Image = Image.FromStream(FS)
+            img = New Bitmap(src)
+        End Using
         FS.Close()
         Return img
     End Function
