@@ -39,13 +39,14 @@ Public Class pnlLibHatches
     Private Sub ADDToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ADDToolStripMenuItem.Click
         Dim nh As HatchPattern
         nh = New HatchPattern("NewHatch")
-        Dim frmEdit As New frmEditHatchPattern(nh, _HatchesLib.HatchNames)
-        ' The new pattern is added to the list and the view only on OK. Cancel discards it.
-        If frmEdit.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            AddHatchButton(nh)
-            _HatchesLib.Hatches.Add(nh)
-            _HatchesLib.Save()
-        End If
+        Using frmEdit As New frmEditHatchPattern(nh, _HatchesLib.HatchNames)
+            ' The new pattern is added to the list and the view only on OK. Cancel discards it.
+            If frmEdit.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                AddHatchButton(nh)
+                _HatchesLib.Hatches.Add(nh)
+                _HatchesLib.Save()
+            End If
+        End Using
 
     End Sub
 
@@ -75,8 +76,14 @@ Public Class pnlLibHatches
 
         n = CopyUtil.GetCopy(_Copied)
         ' The suffix makes the pasted name differ from the source, e.g. "Brick" becomes
-        ' "Brick_COPY".
-        n.Name &= "_COPY"
+        ' "Brick_COPY". A number is appended when that name is already taken.
+        Dim baseName As String = n.Name & "_COPY"
+        n.Name = baseName
+        Dim i As Integer = 2
+        Do While NameExists(n.Name)
+            n.Name = baseName & i.ToString()
+            i += 1
+        Loop
         _HatchesLib.Hatches.Add(n)
         Me.AddHatchButton(n)
         _HatchesLib.Save()
@@ -84,6 +91,13 @@ Public Class pnlLibHatches
         ' Copy.
         _Copied = Nothing
     End Sub
+
+    Private Function NameExists(ByVal name As String) As Boolean
+        For Each item As HatchPattern In _HatchesLib.Hatches
+            If String.Equals(item.Name, name, StringComparison.OrdinalIgnoreCase) Then Return True
+        Next
+        Return False
+    End Function
 
     Private Sub LibraryContextMenu_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles LibraryContextMenu.Opening
         PasteToolStripMenuItem.Visible = _Copied IsNot Nothing
@@ -96,14 +110,15 @@ Public Class pnlLibHatches
         hn = b.Text
         Dim hp As HatchPattern
         hp = _HatchesLib.GetHatchByName(hn)
-        Dim frmEdit As New frmEditHatchPattern(hp, _HatchesLib.HatchNames)
-        If frmEdit.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            CopyUtil.Copy(frmEdit.ModifiedHatch, hp)
-            _HatchesLib.Save()
-            b.Image = frmEdit.ModifiedHatch.Thumbnail(, frmEdit.ModifiedHatch.DefaultThumbnailScale)
-            ' Text is refreshed as well, so later lookups by button text find the renamed pattern.
-            b.Text = frmEdit.ModifiedHatch.Name
-        End If
+        Using frmEdit As New frmEditHatchPattern(hp, _HatchesLib.HatchNames)
+            If frmEdit.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                CopyUtil.Copy(frmEdit.ModifiedHatch, hp)
+                _HatchesLib.Save()
+                b.Image = frmEdit.ModifiedHatch.Thumbnail(, frmEdit.ModifiedHatch.DefaultThumbnailScale)
+                ' Text is refreshed as well, so later lookups by button text find the renamed pattern.
+                b.Text = frmEdit.ModifiedHatch.Name
+            End If
+        End Using
 
     End Sub
 
