@@ -192,8 +192,8 @@ Public Class Application
         ' An error report wraps a project's data. It is opened as that project instead of being
         ' read through the HeatingProject file constructor.
         If ext.EndsWith(ErrorReporting.ErrorReport.FileExtension) Then
-            Dim errReport As New ErrorReporting.ErrorReport()
-            If Serialization.XMLSerializer.SerializeToXml(filename, errReport) = True Then
+            Dim errReport As ErrorReporting.ErrorReport = ErrorReporting.ErrorReport.Load(filename)
+            If errReport IsNot Nothing Then
                 ' The project travels inside the report as compressed base64 text and must be
                 ' decompressed before it is deserialized.
                 Dim str As String = Compression.DecompressFromBase64(errReport.ProjectData64)
