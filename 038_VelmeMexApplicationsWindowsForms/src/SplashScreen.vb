@@ -8,7 +8,11 @@ Public Class SplashScreen
 		Dim fileInfo As New IO.FileInfo(Assembly.GetEntryAssembly.Location)
 		LabelVersionInfo.Text = $"v{assemblyVersion.ToString(3)}   {fileInfo.LastWriteTime.Month}/{fileInfo.LastWriteTime.Year}"
 		LabelTitle.Text = IO.File.ReadAllText(InfoFile)
-   BackgroundImage = Image.FromFile(SplashBackgroundFile)
+		Using loadedImage As Image = Image.FromFile(SplashBackgroundFile)
+			BackgroundImage = New Bitmap(loadedImage)
+		End Using
+		Dim background As Image = BackgroundImage
+		AddHandler Disposed, Sub(sender, e) background.Dispose()
 		BackgroundImageLayout = ImageLayout.Stretch
 		ShowInTaskbar = False
 		Logo.Visible = LogoVisible
