@@ -35,6 +35,7 @@ Public Class frmProjectTemplates
         ' Setting the text here raises TextChanged, which enables OK whenever the project code
         ' leaves a non-empty name.
         txtName.Text = RemoveBadCharactersFromFileName(_project.Code)
+        btnOK.Enabled = SelectedName <> ""
         txtDescription.Text = _project.Description
 
         InitializeControls()
