@@ -560,8 +560,10 @@ Public MustInherit Class pnlStartPage
 
                     'Obtain column's index
                     Dim index = e.Row.Band.Columns.IndexOf(newkey)
-                    e.Row.Band.Columns(index).Hidden = False
-                    e.Row.Band.Columns(index).Header.Caption = Application.Strings(extraData.Key)
+                    If index >= 0 Then
+                        e.Row.Band.Columns(index).Hidden = False
+                        e.Row.Band.Columns(index).Header.Caption = Application.Strings(extraData.Key)
+                    End If
 
                 End If
 
@@ -965,9 +967,11 @@ Public MustInherit Class pnlStartPage
         ' The resized logo, 200 wide, is written only when no logo.png exists yet, so an existing
         ' file is never replaced.
         If Not System.IO.File.Exists(TempTargetLogo) Then
-            Dim bLogo = System.Drawing.Image.FromFile(DefaultLogo)
-            bLogo = Imaging.Utils.ResizeImage(bLogo, 200)
-            bLogo.Save(TempTargetLogo, ImageFormat.Png)
+            Using bLogo = System.Drawing.Image.FromFile(DefaultLogo)
+                Using resizedLogo = Imaging.Utils.ResizeImage(bLogo, 200)
+                    resizedLogo.Save(TempTargetLogo, ImageFormat.Png)
+                End Using
+            End Using
         End If
         content = content.Replace("@logopath@", Application.Folders.StartupPath("pictures", "common", "DefaultCoverLogo.png"))
         Dim TargetInfo = Application.Folders.GetAppDataFolder("about.html")
@@ -1082,16 +1086,16 @@ Public MustInherit Class pnlStartPage
         End If
         Dim applicationName = Application.Current.Name.Replace("ElectricalInst", "PanelCAD για εγκαταστάτες")
         Dim url = $"https://www.vendor.example/api/videos/{applicationName}/{lang}"
-        Dim jsonRaw = Await client.GetAsync(url).Result.Content.ReadAsStringAsync()
+        Dim jsonRaw = Await (Await client.GetAsync(url)).Content.ReadAsStringAsync()
         Dim lst = JsonConvert.DeserializeObject(Of List(Of VideoTutorial))(jsonRaw)
 
         '*************************************************************************
         '*********************** TRUE DIRTY CODE *********************************
         '*********** THIS IS A NOTICE TO HAVE THAT IN MIND ***********************
         '*************************************************************************
-        If applicationName = "HeatingDesign" Then
-            ' Appended whenever the resolved application name is HeatingDesign, whatever the
-            ' language.
+        If applicationName = "HeatingDesign" AndAlso lang = "el" Then
+            ' Appended only for HeatingDesign in Greek; the English list already contains
+            ' them.
             lst.AddRange(Await GetExtraEnglishVideosForGreekHeating(client))
         End If
 
@@ -1140,12 +1144,15 @@ Public MustInherit Class pnlStartPage
                         Dim streamIcon = Await client.GetStreamAsync(v.ThumbnailUrl)
 
                         Dim thumbnail = Image.FromStream(streamIcon)
-                        ' The row is found by YoutubeID. If two videos share an ID, only the first
-                        ' row gets a thumbnail.
-                        Dim row = GridVideos.Rows.First(Function(r) CType(r.ListObject, VideoTutorial).YoutubeID = v.YoutubeID)
-                        row.Cells("Image").Value = thumbnail
-                        ' The index is 1-based, so the row at index 0 shows 1.
-                        row.Cells("Index").Value = row.Index + 1
+                        Invoke(New MethodInvoker(
+                            Sub()
+                                ' The row is found by YoutubeID. If two videos share an ID, only the first
+                                ' row gets a thumbnail.
+                                Dim row = GridVideos.Rows.First(Function(r) CType(r.ListObject, VideoTutorial).YoutubeID = v.YoutubeID)
+                                row.Cells("Image").Value = thumbnail
+                                ' The index is 1-based, so the row at index 0 shows 1.
+                                row.Cells("Index").Value = row.Index + 1
+                            End Sub))
 
                     Catch exc As Exception
                         'Serious error messages are being displayed from the ErrorHandling
