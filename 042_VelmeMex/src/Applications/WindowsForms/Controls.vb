@@ -68,7 +68,7 @@ Public Class Controls
         End Select
         Dim ComparisonMethod As New Comparison(Of Control)(AddressOf CompareTabIndex)
         ' List.Sort is not stable, so controls with equal TabIndex may come back in any order.
-        al.Sort(ComparisonMethod)
+        If SortType <> ControlSortMethod.ByOrderOfPlacement Then al.Sort(ComparisonMethod)
         Return al
     End Function
 
@@ -381,11 +381,11 @@ Public Class ControlsSettings
     Default Public Property SplitterDistance(key As String) As Integer
         Get
             ' Keys are compared case-insensitively. An unknown key reads as -1.
-            Dim s As SplitterSettings = Splitters.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLower)
+            Dim s As SplitterSettings = Splitters.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLowerInvariant)
             If s IsNot Nothing Then Return s.Distance Else Return -1
         End Get
         Set(value As Integer)
-            Dim s As SplitterSettings = Splitters.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLower)
+            Dim s As SplitterSettings = Splitters.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLowerInvariant)
             If s Is Nothing Then
                 ' A key seen for the first time is added, otherwise its distance is overwritten.
                 Splitters.Add(New SplitterSettings(key, value))
@@ -397,11 +397,11 @@ Public Class ControlsSettings
 
     Public Property FormSettings(key As String) As FormSettings
         Get
-            Dim s As FormSettings = Forms.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLower)
+            Dim s As FormSettings = Forms.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLowerInvariant)
             Return s
         End Get
         Set(value As FormSettings)
-            Dim s As FormSettings = Forms.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLower)
+            Dim s As FormSettings = Forms.GetItem(Function(sp) sp.Key.ToLowerInvariant = key.ToLowerInvariant)
             If s Is Nothing Then
                 Forms.Add(value)
             Else
