@@ -55,7 +55,7 @@ Public Class Dialogs
                 .FileName = sInitialFilename
             End If
             .Multiselect = False
-            .ShowDialog() 'Attempt to open the file.
+            If .ShowDialog() <> DialogResult.OK Then Return "" 'Attempt to open the file.
             Return .FileName
         End With
 
