@@ -121,7 +121,7 @@ Public Class frmEditModificationHistory
         e.Layout.Bands.Item(0).Override.RowSelectors = DefaultableBoolean.True
         e.Layout.Override.RowSelectorNumberStyle = RowSelectorNumberStyle.RowIndex
         e.Layout.AutoFitStyle = AutoFitStyle.ResizeAllColumns
-        e.Layout.Override.AllowAddNew = Infragistics.Win.UltraWinGrid.AllowAddNew.TemplateOnTop
+        e.Layout.Override.AllowAddNew = Infragistics.Win.UltraWinGrid.AllowAddNew.No
         ' Grid deletion is off, so rows go only through Delete, which keeps the title, warning and
         ' tool states current.
         e.Layout.Override.AllowDelete = DefaultableBoolean.False
