@@ -521,6 +521,7 @@ Public Class pnlEditPrintSettings
             If d IsNot Nothing Then
                 vd.BaseControl.ActiveDocument.Model.Entities.RemoveItem(d)
             End If
+            _LegBox = Nothing
         End If
         For Each g In _GripFigures
             vd.BaseControl.ActiveDocument.Model.Entities.RemoveItem(g)
@@ -634,7 +635,11 @@ Public Class pnlEditPrintSettings
                 ' preview as a block.
                 bConvertedFined = LoadFromStream(TempDoc, s, ".dwg")
                 s.Close()
-                _FormInsert = VelmeMex.Drawings.Blocks.AddBlockFromDocument(vd.BaseControl.ActiveDocument, TempDoc, New gPoint(0, 0), 0, 1, Nothing, "", AttributeValuesPlusScale)
+                If bConvertedFined Then
+                    _FormInsert = VelmeMex.Drawings.Blocks.AddBlockFromDocument(vd.BaseControl.ActiveDocument, TempDoc, New gPoint(0, 0), 0, 1, Nothing, "", AttributeValuesPlusScale)
+                Else
+                    _FormInsert = Nothing
+                End If
         End Select
         If _FormInsert IsNot Nothing Then
             _FormInsert.SetUnRegisterDocument(vd.BaseControl.ActiveDocument)
@@ -681,9 +686,9 @@ Public Class pnlEditPrintSettings
         Dim DocumentBox As New VelmeMex.Geometry.Box(New VelmeMex.Geometry.Point(DocBoundingBox.Left, DocBoundingBox.Bottom), New VelmeMex.Geometry.Point(DocBoundingBox.Right, DocBoundingBox.Top))
         DocumentBox.FitInto(DocRect)
         If _OriginalDocumentWidth > 0 Then
-            ' Example: fitted width 200 and original width 10 give 200 / 10000 = 0.02, which the
+            ' Example: with a unit factor of 1000, fitted width 200 and original width 10 give 0.02, which the
             ' spin box shows as 50. A zero width keeps the previous scale.
-            _PrintSettings.Scale = DocumentBox.Width / (_OriginalDocumentWidth * 1000)
+            _PrintSettings.Scale = DocumentBox.Width / (_OriginalDocumentWidth * _DU)
 
         End If
         _PrintSettings.DocumentPosition = New VelmeMex.Geometry.Point(DocumentBox.Left, DocumentBox.Bottom)
@@ -696,9 +701,9 @@ Public Class pnlEditPrintSettings
         _ChangeByCode = False
         If _LegendBlock IsNot Nothing Then
             Dim LegendTargetWidth_mm As Double = 50
-            ' x is the net area's width minus 50, measured from 0 rather than from the area's left
-            ' edge. A net area from x 5 to 205 puts the legend at x 150.
-            _PrintSettings.LegendPosition = New VelmeMex.Geometry.Point(DocRect.Width - LegendTargetWidth_mm, DocRect.Bottom)
+            ' x is the net area's right edge minus 50. A net area from x 5 to 205 puts the legend
+            ' at x 155.
+            _PrintSettings.LegendPosition = New VelmeMex.Geometry.Point(DocRect.Right - LegendTargetWidth_mm, DocRect.Bottom)
             If _LegendBlock.BoundingBox.Width > 0 Then
                 ' Makes the legend 50 wide. A zero-width block keeps the previous LegendScale and
                 ' avoids dividing by zero.
@@ -1124,12 +1129,12 @@ Public Class pnlEditPrintSettings
                         ' Inserted before "Other" so that entry stays last. The path is also
                         ' remembered so FillComboForms adds it again.
                         ComboForm.Items.Insert(ComboForm.Items.Count - 1, newForm)
-                        _PrintSettings.Form.Type = FormFile.FormTypes.Browsed
-                        _PrintSettings.Form.FilePath = d.FileName
                         If _AbsolutePathsSelected.Contains(d.FileName) = False Then
                             _AbsolutePathsSelected.Add(d.FileName)
                         End If
                     End If
+                    _PrintSettings.Form.Type = FormFile.FormTypes.Browsed
+                    _PrintSettings.Form.FilePath = newForm.FilePath
                     SetComboFormSelectedItem(newForm)
                 Else
                     'we have already changed selection to "Other" (last of combo) but then user has selected Cancel.
