@@ -103,13 +103,14 @@ Public Class pnlProjectData
     End Sub
 
     Private Sub ButtonExportImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExportImage.Click
-        Dim dialog As SaveFileDialog = New SaveFileDialog
+        Using dialog As SaveFileDialog = New SaveFileDialog
         dialog.FileName = "ProjectImage"
         dialog.Filter = "JPEG Files|*.jpg"
         If dialog.ShowDialog = DialogResult.OK Then
             ' The image is always written as JPEG, whatever extension the user types.
             _project.Image.Save(dialog.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
         End If
+        End Using
     End Sub
 
     Public ReadOnly Property ResxFiles() As System.Collections.Generic.List(Of String) Implements ILocalizable.ResxFiles
