@@ -58,6 +58,7 @@ Namespace Applications.WindowsForms
 			' Ortho starts in step with the document.
 			CType(VDrawToolStrip.Items("VDOrtho"), ToolStripButton).Checked = Document.OrthoMode
 			CType(VDrawToolStrip.Items("VDOsnap"), ToolStripButton).CheckOnClick = True
+			CType(VDrawToolStrip.Items("VDOsnap"), ToolStripButton).Checked = Not ((Document.osnapMode And VectorDraw.Geometry.OsnapMode.onothing) = VectorDraw.Geometry.OsnapMode.onothing)
 			Return VDrawToolStrip
 		End Function
 
@@ -442,7 +443,7 @@ Namespace Applications.WindowsForms
 					'3D:
 				Case "VD3DROTATE"
 					VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Vrot(Document)
-				Case "VDVIEWWIRE"
+				Case "VDVIEWWIRE", "WIREFRAME"
 					VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Wire(Document)
 				Case "VDSHADOWSON"
 					VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_ShadeOn(Document)
@@ -468,9 +469,9 @@ Namespace Applications.WindowsForms
 					VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_VINW(Document)
 				Case "VDVIEWNE"
 					VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_VINE(Document)
-				Case "VDVIEWRENDER"
+				Case "VDVIEWRENDER", "RENDER"
 					VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Render(Document)
-				Case "VDVIEWHIDDEN"
+				Case "VDVIEWHIDDEN", "HIDE"
 					VectorDraw.Professional.ActionUtilities.vdCommandAction.View3D_Hide(Document)
 			End Select
 			Return Nothing
