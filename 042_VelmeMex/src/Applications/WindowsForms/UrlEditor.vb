@@ -86,6 +86,7 @@ Public Class UrlEditor
                 _Url.Company = Me.Company
                 _Url.NoOfPages = Me.NoOfPages
                 _Url.ReferencePage = Me.ReferencePage
+                _Url.Kind = Me.Kind
             End If
             Return _Url
         End Get
