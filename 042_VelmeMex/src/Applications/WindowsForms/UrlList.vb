@@ -147,6 +147,9 @@ Public Class UrlList
         If (CanEdit) Then
             If (Not layout.Bands(0).Columns.Exists("UNBOUND_Edit")) Then layout.Bands(0).Columns.Add("UNBOUND_Edit", "")
             If (Not layout.Bands(0).Columns.Exists("UNBOUND_Delete")) Then layout.Bands(0).Columns.Add("UNBOUND_Delete", "")
+        Else
+            If (layout.Bands(0).Columns.Exists("UNBOUND_Edit")) Then layout.Bands(0).Columns.Remove("UNBOUND_Edit")
+            If (layout.Bands(0).Columns.Exists("UNBOUND_Delete")) Then layout.Bands(0).Columns.Remove("UNBOUND_Delete")
         End If
 
         Dim vl As Infragistics.Win.ValueList
@@ -213,7 +216,7 @@ Public Class UrlList
                 End Try
 
             Case "UNBOUND_Edit"
-                Dim fr As New UrlEditor(_Language, ActiveURL)
+                Using fr As New UrlEditor(_Language, ActiveURL)
                 If (fr.ShowDialog = Windows.Forms.DialogResult.OK) Then
                     Dim Changes As New List(Of UndoableChange)
                     For Each item In fr.GetPropertyValueChanges
@@ -227,6 +230,7 @@ Public Class UrlList
                     ' applied to the list is shown.
                     UpdateSourceData()
                 End If
+                End Using
 
             Case "UNBOUND_Delete"
                 Dim cmd As New Command(UndoableChange.RemoveFromList(ActiveURL, _LastSource, Nothing, "", -1), "", Nothing, Nothing)
@@ -240,13 +244,14 @@ Public Class UrlList
     End Sub
 
     Private Sub ToolStripMenuItemAdd_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemAdd.Click
-        Dim fr As New UrlEditor(_Language, New Url)
+        Using fr As New UrlEditor(_Language, New Url)
         If (fr.ShowDialog = Windows.Forms.DialogResult.OK) Then
             Dim NewItem As Url = fr.Url(True)
             Dim cmd As New Command(UndoableChange.AddToList(NewItem, CType(_LastSource, IList)))
             RaiseEvent ChangedData(Me, cmd)
             UpdateSourceData()
         End If
+        End Using
     End Sub
 
     Private Sub GridCircuits_SelectionDrag(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles GridUrls.SelectionDrag
