@@ -120,7 +120,7 @@ Public Class WaitFormAdvanced
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim file As String
-        file = "wait" & _WaitNo & ".png"
+        file = "Common\wait" & _WaitNo & ".png"
         pic.Image = Utils.GetImage(file)
         pic.Refresh()
         System.Windows.Forms.Application.DoEvents()
