@@ -20,9 +20,10 @@ Public Class frmDialogWithCheck
   ''' </summary>
   Public Shared Function DisplayDialog(ByVal Title As String, ByVal Message As String,
                                        Optional ByVal icon As Icons = Icons.Info) As Boolean
-    Dim frm As New frmDialogWithCheck(Title, Message, icon)
-    frm.ShowDialog()
-    Return frm.DontShowAgainChecked
+    Using frm As New frmDialogWithCheck(Title, Message, icon)
+      frm.ShowDialog()
+      Return frm.DontShowAgainChecked
+    End Using
   End Function
 
   Dim _Strings As LocalizedStrings
