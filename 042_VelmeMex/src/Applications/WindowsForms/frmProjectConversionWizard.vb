@@ -155,6 +155,10 @@ Public Class frmProjectConversionWizard
             args.SelectedProjectNodes = SelectedProjectNodes.ToArray
             args.OutPutFolder = Me.textFolder.Text
             _bWorker.RunWorkerAsync(args)
+        Else
+            Me.UseWaitCursor = False
+            btnCancel.Enabled = False
+            btnPrevious.Enabled = True
         End If
     End Sub
 
@@ -193,6 +197,15 @@ Public Class frmProjectConversionWizard
                     txt &= " [FAILED] " & vbCrLf & "   " & ex.Message & vbCrLf
                     bError = True
                     IO.File.AppendAllText(ErrFile, txt)
+                Catch ex As Exception
+                    txt &= vbCrLf & VelmeMex.StringFunctions.Merge(Me.Strings("%%Message_ConvertingProject%%"), projCode)
+                    txt &= " [FAILED] " & vbCrLf & "   " & ex.Message & vbCrLf
+                    bError = True
+                    Try
+                        IO.File.AppendAllText(ErrFile, txt)
+                    Catch logEx As Exception
+                        txt &= "   " & logEx.Message & vbCrLf
+                    End Try
                 End Try
                 ' Counts every processed project, failed or not.
                 i += 1
@@ -243,6 +256,9 @@ Public Class frmProjectConversionWizard
         btnNext.Enabled = True
         Me.btnNext.Text = Me.Strings("btnFinish_OK")
         Me.lblInfo.Text = Me.Strings("lblInfo_Finish")
+        If e.Error IsNot Nothing Then
+            Me.txtProgress.Text &= vbCrLf & " [FAILED] " & e.Error.Message
+        End If
         Me.UseWaitCursor = False
     End Sub
 
