@@ -115,7 +115,7 @@ Public Class frmSelectFromGrid
             Else
                 ' Widths pair with VisibleColumns by index, so each name used must be a column key
                 ' in band 0.
-                For i As Integer = 0 To columnWidths.Length - 2
+                For i As Integer = 0 To columnWidths.Length - 1
                     .Bands(0).Columns(VisibleColumns(i)).Width = columnWidths(i)
                 Next
             End If
