@@ -7,8 +7,8 @@ Public Class frmSplash
     Public Sub New()
         InitializeComponent()
         LabelTitle.Text = Application.Current.Label
-        ' The relative path is resolved against the current working directory.
-        BackgroundImage = Image.FromFile("splash-background.jpg")
+        ' The image path is resolved against the executable's folder.
+        BackgroundImage = Image.FromFile(IO.Path.Combine(IO.Path.GetDirectoryName(Assembly.GetEntryAssembly.Location), "splash-background.jpg"))
 
         Dim Version As Version = Assembly.GetEntryAssembly.GetName.Version
 
