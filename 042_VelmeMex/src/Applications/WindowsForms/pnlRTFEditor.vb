@@ -114,9 +114,11 @@ Partial Public Class pnlRTFEditor
         ' Each successful Find selects the match, so assigning SelectedText replaces exactly that
         ' match. The loop ends when Find returns -1. Without lAll at most one replacement is made,
         ' and 0 is returned when nothing matches.
-        Do Until txtEditor.Find(textToFind, finds) = -1
+        Dim start As Integer = 0
+        Do Until txtEditor.Find(textToFind, start, finds) = -1
             n += 1
             txtEditor.SelectedText = textToInsert
+            start = txtEditor.SelectionStart
 
             If lAll = False And n = 1 Then
                 Replace = n
