@@ -71,9 +71,10 @@ Public Class frmUnhandledException
     End Sub
 
     Private Sub LinkDetails_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelDetails.LinkClicked
-        Dim frm As New frmErrorInfo(_tex, _Language)
+        Using frm As New frmErrorInfo(_tex, _Language)
 
-        frm.ShowDialog()
+            frm.ShowDialog()
+        End Using
 
     End Sub
 End Class
