@@ -67,7 +67,7 @@ Public Class pnlErrorLog
                 .Columns("DateTime").DataType = GetType(Date)
                 .Columns("DateTime").Header.VisiblePosition = 0
                 .Columns("DateTime").Width = 200
-                .Columns("DateTime").Format = "yyyy.MM.dd hh:mm:ss"
+                .Columns("DateTime").Format = "yyyy.MM.dd HH:mm:ss"
             End If
             .Columns("Message").Header.VisiblePosition = 1
             .Columns("Message").Hidden = False
@@ -114,15 +114,19 @@ Public Class pnlErrorLog
             ' Answering No here still clears the log.
             If Result = MsgBoxResult.Yes Then ReportErrors(_language, Unreported)
         End If
-        Try
-            ' One failed delete ends the loop and skips the remaining files, yet the list is still
-            ' cleared below.
-            For Each Report As ErrorReport In _Errors
+        ' A failed delete skips only that file, which stays in the list.
+        Dim Failed As New List(Of ErrorReport)
+        For Each Report As ErrorReport In _Errors
+            Try
                 System.IO.File.Delete(Report.File)
-            Next
-        Catch ex As Exception
-        End Try
+            Catch ex As Exception
+                Failed.Add(Report)
+            End Try
+        Next
         _Errors.Clear()
+        For Each Report As ErrorReport In Failed
+            _Errors.Add(Report)
+        Next
 
     End Sub
 
@@ -152,6 +156,7 @@ Public Class pnlErrorLog
 
         pnlSendErrors = New frmSendErrorReports(UnreportedErrors())
         pnlSendErrors.ShowDialog()
+        pnlSendErrors.Dispose()
         Return True
 
     End Function
@@ -181,6 +186,7 @@ Public Class pnlErrorLog
                 ErrorReport)
             Dim pnlError As New frmErrorInfo(selectedError, _language)
             pnlError.ShowDialog()
+            pnlError.Dispose()
         End If
     End Sub
 
