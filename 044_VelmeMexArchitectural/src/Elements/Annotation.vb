@@ -292,7 +292,6 @@ Namespace Elements
             ' start as a grip.
             If Style = Styles.RectangleSimple Then
                 _Grips.Add(New aPoint(ArrowStartPoint, Me, aPoint.PointType.PolylinePoint))
-                _Grips.Add(New aPoint(ArrowEndPoint, Me, aPoint.PointType.PolylinePoint))
             Else
                 Dim mindistancetoendarrow As Double = 9999, thelinesegmentindexhavingClosestPointtoEndArrow As Integer = 0
                 Dim theClosestPointtoEndArrowOnLineSegment As Point = Nothing
@@ -401,7 +400,7 @@ Namespace Elements
             Result.Figures.Add(v)
             If Me.Style = Styles.RectangleSimple Then
                 Dim lnrect As New Line(Me.ArrowStartPoint, Me.ArrowEndPoint)
-                Result.Figures.Add(lnrect.ToVdline(Document, Me.BorderColor))
+                Result.Figures.Add(lnrect.ToVdline(Document, PolyLineColor))
                 Result.Figures.Add(General.GetMarkPoint(lnrect.FromPoint.TogPoint, Document))
                 Result.Figures.Add(General.GetMarkPoint(lnrect.ToPoint.TogPoint, Document))
             End If
