@@ -161,7 +161,7 @@ Public Class Beam
     End Sub
 
     Public Overrides Function IsPointInside(p As Point, Optional Threshold As Double = 0.05) As Boolean
-        Return BoundingBox.IsPointInside(p) AndAlso _Bottom.Includes(p) OrElse _Top.Includes(p)
+        Return BoundingBox.IsPointInside(p) AndAlso (_Bottom.Includes(p) OrElse _Top.Includes(p))
     End Function
 
     Public Overrides Function Overlaps(other As Element) As Geometry.Polyline
@@ -175,7 +175,7 @@ Public Class Beam
     End Sub
 
     Public Overrides Function GetOutline(Document As VectorDraw.Professional.vdObjects.vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
-        Return (New vdPolyline() {_Bottom.ToVdPolyline(Document, New System.Drawing.Color)}).Cast(Of vdFigure).ToList
+        Return (New vdPolyline() {_Bottom.ToVdPolyline(Document, color)}).Cast(Of vdFigure).ToList
     End Function
 
     Public Overrides Function GetSketch(document As VectorDraw.Professional.vdObjects.vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, Optional forFloor As Floor = Nothing) As Sketches.Sketch
@@ -209,6 +209,7 @@ Public Class Beam
         _Bottom.AddZ(zd)
         _Top.AddZ(zd)
         MyBase.Floor = newFloor
+        UpdateGeometry()
     End Sub
 
     ''' <summary>
