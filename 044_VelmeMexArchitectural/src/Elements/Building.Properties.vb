@@ -94,12 +94,12 @@ Partial Public Class Building
         End Get
         Set(ByVal value As Units)
             Dim bInitializeUnitsEvent As Boolean = False
-            ' Only the first assignment, made while _Units is Nothing, subscribes to UnitsChanged,
-            ' and it dereferences value, so that value must not be Nothing. Later assignments do
-            ' not subscribe to the new instance.
-            If _Units Is Nothing Then
-                bInitializeUnitsEvent = True
+            ' Each assignment moves the UnitsChanged subscription from the old instance to the new
+            ' one. A value of Nothing leaves no subscription.
+            If _Units IsNot Nothing Then
+                RemoveHandler CType(_Units, Units).UnitsChanged, AddressOf UnitsChanged
             End If
+            bInitializeUnitsEvent = value IsNot Nothing
             _Units = value
             If bInitializeUnitsEvent Then AddHandler CType(_Units, Units).UnitsChanged, AddressOf UnitsChanged
         End Set
