@@ -79,6 +79,9 @@ Partial Public Class Building
         RemoveHandler _Rooms.AddedItem, AddressOf RoomAddedHandler
         RemoveHandler _Rooms.RemovedItem, AddressOf RoomRemovedHandler
 
+        RemoveHandler _Flats.AddedItem, AddressOf FlatAddedHandler
+        RemoveHandler _Flats.RemovedItem, AddressOf FlatRemovedHandler
+
         RemoveHandler _Elements.AddedItem, AddressOf ElementAddedHandler
         RemoveHandler _Elements.RemovedItem, AddressOf ElementRemovedHandler
 
