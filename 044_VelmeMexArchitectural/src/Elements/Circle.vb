@@ -215,7 +215,7 @@ Public Class Circle
     End Sub
     Public Overrides Function IsPointInside(p As Geometry.Point, Optional Threshold As Double = 0.05) As Boolean
         ' The bounding box test rejects distant points before the distance is computed.
-        If Not BoundingBox.IsPointInside(p) Then Return False
+        If Not BoundingBox.IsPointInside(p, Threshold) Then Return False
         ' Any point on the filled disk counts as inside, not just points near the outline.
         Return p.Distance2D(Center) <= Radius + Threshold
     End Function
