@@ -310,6 +310,7 @@ Namespace Elements
             Bottom.AddZ(dZ)
             Top.AddZ(dZ)
             Me.Floor = newFloor
+            UpdateGeometry()
         End Sub
 
         ''' <summary>
