@@ -16,9 +16,11 @@ Namespace Elements
         End Sub
 
         Public Sub New(Category As MaterialsCategory, Name As String, Color3D As Color, Image3D As String)
-            _Category.Obj = Category
+            LibraryGuid = _guid
+            Me.Category = Category
             _Name.Value = Name
             _Color3D.SystemColor = Color3D
+            _TextureImage.Value = Image3D
         End Sub
 
         Public Sub New(rowMaterial As DataRow)
@@ -392,9 +394,10 @@ Namespace Elements
                     ' TextureFile returns a path even when no such file exists, so existence is
                     ' checked here before loading.
                     If TextureFile <> "" AndAlso IO.File.Exists(TextureFile) Then
-                        thumb = System.Drawing.Image.FromFile(TextureFile)
+                        Dim fullImage As System.Drawing.Image = System.Drawing.Image.FromFile(TextureFile)
                         ' Keeps only the 64x64 top-left corner of the texture.
-                        thumb = Imaging.Utils.Crop(thumb, New Point(0, 0), New Point(64, 64))
+                        thumb = Imaging.Utils.Crop(fullImage, New Point(0, 0), New Point(64, 64))
+                        fullImage.Dispose()
                     Else
                         ' With no usable texture, the thumb is a plain 64x64 image in the 3D
                         ' colour.
