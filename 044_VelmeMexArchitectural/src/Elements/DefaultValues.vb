@@ -111,7 +111,7 @@ Public NotInheritable Class DefaultValues
 
     Property MoveDistanceThresholdPixels As Integer
         Get
-            Return 5
+            Return _MoveDistanceThreshold.Value
         End Get
         Set(value As Integer)
             _MoveDistanceThreshold.Value = value
