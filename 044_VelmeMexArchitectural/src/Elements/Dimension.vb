@@ -426,19 +426,19 @@ Public Class Dimension
     End Property
     Public ReadOnly Property RightExtensionLine As Line
         Get
-            ' The foot is moved ExtensionLinesBottomDistance from the measured point toward +π/2,
-            ' and the top stops ExtensionLinesTopDistance short of the measure line toward −π/2.
+            ' The foot is moved ExtensionLinesBottomDistance from the measured point toward the
+            ' measure line, and the top stops ExtensionLinesTopDistance short of the measure line.
             ' With an offset of 0.2 and the defaults of 0 and 0.05, the line runs from the point
             ' to 0.15 from the base line.
-            Dim pFrom = BaseLine.ToPoint.Polar(BaseLine.Angle + Math.PI / 2, _ExtensionLinesBottomDistance.Value)
-            Dim pTo = MeasureLine.ToPoint.Polar(MeasureLine.Angle - Math.PI / 2, _ExtensionLinesTopDistance.Value)
+            Dim pFrom = BaseLine.ToPoint.Polar(BaseLine.Angle + MeasureLineOffsetAngle, _ExtensionLinesBottomDistance.Value)
+            Dim pTo = MeasureLine.ToPoint.Polar(MeasureLine.Angle + MeasureLineOffsetAngle - Math.PI, _ExtensionLinesTopDistance.Value)
             Return New Line(pFrom, pTo)
         End Get
     End Property
     Public ReadOnly Property LeftExtensionLine As Line
         Get
-            Dim pFrom = BaseLine.FromPoint.Polar(BaseLine.Angle + Math.PI / 2, _ExtensionLinesBottomDistance.Value)
-            Dim pTo = MeasureLine.FromPoint.Polar(MeasureLine.Angle - Math.PI / 2, _ExtensionLinesTopDistance.Value)
+            Dim pFrom = BaseLine.FromPoint.Polar(BaseLine.Angle + MeasureLineOffsetAngle, _ExtensionLinesBottomDistance.Value)
+            Dim pTo = MeasureLine.FromPoint.Polar(MeasureLine.Angle + MeasureLineOffsetAngle - Math.PI, _ExtensionLinesTopDistance.Value)
             Return New Line(pFrom, pTo)
         End Get
     End Property
@@ -664,12 +664,9 @@ Public Class Dimension
         Dim nClear As Double = 0.05
         Dim nAng = BaseLine.Angle
         Dim nAngle As Double = nAng
-        Dim lnDist As New Line(BaseLine.FromPoint, MeasureLine.ToPoint)
-        ' lnDist runs from the measured start point to the far end of the measure line. Its angle
-        ' falls below BaseLine.Angle when the measure line lies on the −π/2 side, and nAngle is
-        ' then turned by π. That swaps which displaced copies of the extension lines are used as
-        ' the out and in sides.
-        If lnDist.Angle - BaseLine.Angle < 0 Then
+        ' When the measure line lies on the −π/2 side, nAngle is turned by π. That swaps which
+        ' displaced copies of the extension lines are used as the out and in sides.
+        If MeasureLineOffsetAngle < 0 Then
             nAngle += Math.PI
         End If
 
@@ -795,6 +792,7 @@ Public Class Dimension
         For Each dl In EdgeLines
             'Edge line
             Dim vdLine = dl.ToVdline(document, EdgeLinesColor, Lines.GetVDLineWeight(EdgeLinesLineWeight))
+            vdLine.LineType = document.LineTypes.FindName(EdgeLinesLineType)
             If SketchType = Sketcher2D.SketchType.Pale Then vdLine.PenColor.SystemColor = System.Drawing.Color.LightGray
             vdLine.LineTypeScale = EdgeLinesLineTypeScale
             Figures.Add(vdLine)
