@@ -444,7 +444,7 @@ Public Class Door
                 figures.Add(VdLeft)
                 figures.Add(VdRight)
             Case ViewTypes3D.Solid
-                Dim FaceColor As Color = If(Selected, Color.FromArgb(0, 0, 255, 0),
+                Dim FaceColor As Color = If(Selected, Color.FromArgb(0, 255, 0),
                                      Color.Brown)
 
                 ' The solid face stands on the wall's middle line, at the sum of floor, wall and
