@@ -131,13 +131,13 @@ Public MustInherit Class Flat
 #Region " Methods "
 
   Public Shared Operator =(f1 As Flat, f2 As Flat) As Boolean
-    ' Both operators return False when either side is Nothing, so <> is not always the negation of
-    ' =.
-    If f1 Is Nothing Or f2 Is Nothing Then Return False Else Return f1.guid = f2.guid
+    ' Two Nothing values are equal and Nothing never equals a real flat, so <> is always the
+    ' negation of =.
+    If f1 Is Nothing OrElse f2 Is Nothing Then Return f1 Is f2 Else Return f1.guid = f2.guid
   End Operator
 
   Public Shared Operator <>(f1 As Flat, f2 As Flat) As Boolean
-    If f1 Is Nothing Or f2 Is Nothing Then Return False Else Return f1.guid <> f2.guid
+    Return Not (f1 = f2)
   End Operator
 
   Public Overrides Function ToString() As String
