@@ -114,7 +114,7 @@ Namespace Elements
         Public Sub AddOverlaps(w As Wall)
             ' An overlap is stored only when Overlaps returns a polyline. Nothing means the two
             ' walls do not intersect.
-            For Each wall2 In Building.GetWalls(Building.ActiveFloor)
+            For Each wall2 In Building.GetWalls(Me)
                 If NeedToCheckWallsForOverlap(w, wall2) Then
                     Dim overlapPL As Geometry.Polyline = w.Overlaps(wall2)
                     If Not overlapPL Is Nothing Then
