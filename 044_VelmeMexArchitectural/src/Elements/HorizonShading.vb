@@ -251,9 +251,13 @@ Namespace Elements
         End Function
 
         Public Function ApplyTo(surface As Surface) As IEnumerable(Of UndoableChange)
-            ' A surface without a shading receives this instance itself. A surface that already
+            ' A surface without a shading receives a copy bound to that surface. A surface that already
             ' has one keeps its object and gets property-by-property changes.
-            If surface.HorizonShading Is Nothing Then Return {New UndoableChange(surface, "HorizonShading", Me, Nothing, "")}
+            If surface.HorizonShading Is Nothing Then
+                Dim res As New HorizonShading(surface)
+                SetValuesTo(res)
+                Return {New UndoableChange(surface, "HorizonShading", res, Nothing, "")}
+            End If
             Return ApplyTo(surface.HorizonShading)
         End Function
 
