@@ -17,7 +17,7 @@ Namespace Elements
          Me.building = building
 
          ' Count the elements of each type into counters
-         counters = building.Elements.GroupBy(Of Type)(Function(e) e.GetType).ToDictionary(Function(g) g.Key, Function(g) If(g.Last.Name.HasIntegerPart(), GetMaxNumber(g), g.Count))
+         counters = building.Elements.GroupBy(Of Type)(Function(e) e.GetType).ToDictionary(Function(g) g.Key, Function(g) If(g.Any(Function(e) e.Name.HasIntegerPart()), GetMaxNumber(g), g.Count))
 
       End Sub
 
@@ -111,9 +111,9 @@ Namespace Elements
                                                           In building.Elements
                                                           Where e.Name.GetStringPart = prefix
                                                           Order By e.Name).ToList
-            ' The count of names sharing a prefix sets the range checked. For example, W1, W2 and
-            ' W4 give a count of 3, so W3 is reported and W4 is never checked.
-            Dim namesWithPrefix = allNumbersForPrefix.Count
+            ' The highest number among names sharing a prefix sets the range checked. For example, W1, W2 and
+            ' W4 give a highest number of 4, so W3 is reported.
+            Dim namesWithPrefix = allNumbersForPrefix.Select(Function(e) e.Name.GetIntegerPart).Where(Function(n) n.HasValue).Select(Function(n) n.Value).DefaultIfEmpty(0).Max
             For i = 1 To namesWithPrefix
                If Not allNames.Contains(String.Format("{0}{1}", prefix, i)) Then
                   result.Add(String.Format("Name numbering gap: {0}{1}", prefix, i))
