@@ -98,12 +98,12 @@ Public Class NeighboringBuilding
         Me._BoundingBox = New Box(Me.Base)
     End Sub
     Public Function GetShadingSegment(surface As Surface) As Line
-        ' A surface whose mid-height is at or above the top of HeightSpan gets no shading segment.
-        If surface.AbsoluteHeightSpan.Middle >= Me.HeightSpan.Top Then Return Nothing
+        ' A surface whose mid-height is at or above AbsoluteTop gets no shading segment.
+        If surface.AbsoluteHeightSpan.Middle >= Me.AbsoluteTop Then Return Nothing
         ' Of the roof edges at top height, only those passing surface.Faces with 160 are kept.
         ' Each is ranked by the inclination of the line from its midpoint to the origin of the
         ' surface's out vector, and the lowest wins. Returns Nothing when no edge passes.
-        Return Me.RoofPerimeter.WithZ(Me.HeightSpan.Top).LineSegments.
+        Return Me.RoofPerimeter.WithZ(Me.AbsoluteTop).LineSegments.
                 Where(Function(seg) surface.Faces(seg.MidPoint, 160)).
                 Select(Function(seg) New With {.ShadingSegment = seg, .InclinationAngle = New Line(seg.MidPoint, surface.OutVector.FromPoint, "").InclinationAngle}).
                 OrderBy(Function(t) t.InclinationAngle).
