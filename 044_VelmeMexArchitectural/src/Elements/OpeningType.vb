@@ -956,9 +956,9 @@ Namespace Elements
                 ' Here zero counts as a limit, so with UMax = 0 every positive U is flagged. Only
                 ' a negative UMax, such as the default -1, turns this check off.
                 If UMax >= 0.0 AndAlso U > UMax Then
-                    Dim Urange = ""
-                    Dim propert = ""
+                    Dim propert = UmaxCategory.ToString()
                     If Info IsNot Nothing AndAlso Info.ContainsKey(propert) AndAlso Info.ContainsKey("UmaxInfo") Then
+                        Dim Urange = UmaxCategoryName
                         Me.SetError($"{StringFunctions.Merge(Info("UmaxInfo"), Urange)}{vbNewLine}{StringFunctions.Merge(Info(propert), UMax.ToString("N3"))} {_U.UnitText(False, True)}")
                     End If
                     ' This property error is set whether or not the localized message was found.
