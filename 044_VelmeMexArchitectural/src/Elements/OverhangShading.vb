@@ -254,7 +254,8 @@ Namespace Elements
             ' building's north angle on either side. For example, an out angle of 100° with north
             ' at 90° differs by 10°, so this returns True.
             Dim outAngle As Double = Angle.RToD(Surface.OutVector.Angle, False)
-            Return Math.Abs(outAngle - buil.NorthAngleDegrees) < 45
+            Dim diff As Double = Math.Abs(outAngle - buil.NorthAngleDegrees) Mod 360
+            Return Math.Min(diff, 360 - diff) < 45
 
          End Get
       End Property
@@ -356,10 +357,12 @@ Namespace Elements
       ''' <returns>A list of undoable changes</returns>
       Public Function ApplyTo(other As Surface) As IEnumerable(Of UndoableChange)
 
-         ' With no existing shading, the change assigns this instance itself, so both surfaces
-         ' then share one OverhangShading object.
+         ' With no existing shading, the change assigns a new OverhangShading for the other
+         ' surface that holds copies of this shading's values.
          If other.OverhangShading Is Nothing Then
-            Return {New UndoableChange(other, "OverhangShading", Me, Nothing, "")}
+            Dim shading As New OverhangShading(other)
+            SetValuesTo(shading)
+            Return {New UndoableChange(other, "OverhangShading", shading, Nothing, "")}
          Else
             Dim undoCommand As IEnumerable(Of UndoableChange) = ApplyTo(other.OverhangShading)
             ' ToList reads the property values now, not when the caller later enumerates the
