@@ -39,7 +39,7 @@ Public Class Overlap
     End Sub
     Public Shared Function ListContains(l As List(Of Overlap), w1 As Wall, w2 As Wall) As Boolean
         For Each o In l
-            If o.Wall2 Is Nothing Then Return False
+            If o.Wall2 Is Nothing Then Continue For
             ' Order does not matter: (w1, w2) and (w2, w1) both match the same record.
             If o.Wall1 = w1 AndAlso o.Wall2 = w2 Then Return True
             If o.Wall1 = w2 AndAlso o.Wall2 = w1 Then Return True
@@ -48,10 +48,10 @@ Public Class Overlap
     End Function
     Public Shared Function ListContains(l As List(Of Overlap), w1 As Wall, c1 As Column) As Boolean
         For Each o In l
-            If o.Column Is Nothing Then Return False
+            If o.Column Is Nothing Then Continue For
             ' The wall may sit in either slot, so Wall1 and Wall2 are both checked against w1.
             If o.Wall1 = w1 AndAlso o.Column = c1 Then Return True
-            If o.Wall2 Is Nothing Then Return False
+            If o.Wall2 Is Nothing Then Continue For
             If o.Wall2 = w1 AndAlso o.Column = c1 Then Return True
         Next
         Return False
