@@ -64,7 +64,9 @@ Public Class RoofFace
     End Function
 
     Public Function Clone() As RoofFace
-        Return New RoofFace(Points, Edge)
+        Dim r As New RoofFace(Points, New Edge(Edge.GetDisplaced(Edge.FromPoint, Edge.FromPoint), Edge.FaceSlope))
+        r.SkyLights.AddRange(SkyLights)
+        Return r
     End Function
 
     Public Overrides Sub Displace(vector As Line)
@@ -150,6 +152,7 @@ Public Class RoofFace
                 l.Add(New Triangle(gt).To3DFace(d, AddZ, Nothing))
             Next
         End If
+        If Not color.IsEmpty Then l.ForEach(Sub(f) f.PenColor.SystemColor = color)
         Return l
     End Function
 
