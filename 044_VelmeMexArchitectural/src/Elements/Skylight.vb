@@ -421,7 +421,7 @@ Public Class Skylight
                 yield GetBottomExteriorLine()
             End If
 
-            If OpeningType.ThermalBridgeSides.Psi > 0 Then
+            If OpeningType.ThermalBridgeSides.Psi > 0 AndAlso IsRectangle Then
                 yield GetLeftExteriorLine()
                 yield GetRightExteriorLine()
             End If
