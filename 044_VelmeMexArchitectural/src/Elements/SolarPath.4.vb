@@ -25,7 +25,7 @@ Partial Public Class SolarPath
         ' SolarTime must be "hours:minutes" with numeric parts. Otherwise Split or CInt throws.
         Dim startHour = CInt(Floor.Building.SolarSettings.SolarTime.Split(":")(0))
         Dim startMin = CInt(Floor.Building.SolarSettings.SolarTime.Split(":")(1))
-        For i = 0 To 24 Step 1
+        For i = 0 To 23 Step 1
             For j = 0 To 59 Step 1
                 ' Each minute of the day is sampled, but only minutes with the sun above the
                 ' horizon are kept.
