@@ -605,9 +605,9 @@ Public Class Surface
         s.EnergyTransparentType = EnergyTransparentType
         s._OutVectorFromPoint = _OutVectorFromPoint.Copy
         s._OutVectorToPoint = _OutVectorToPoint.Copy
-        s._Angle = _Angle
-        s._Room = _Room
-        s._AdjacentSpace = _AdjacentSpace
+        s._Angle.Value = _Angle.Value
+        s._Room.Obj = _Room.Obj
+        s._AdjacentSpace.Obj = _AdjacentSpace.Obj
         Return s
     End Function
 
@@ -1153,9 +1153,9 @@ Public Class Surface
         Return viewPolyline.Includes(point)
     End Function
     ''' <summary>
-    ''' The fan is the midpoint plus 16 rim points. Rim point k (k = 0 to 15) sits at the out-vector
+    ''' The fan is the midpoint plus 17 rim points. Rim point k (k = 0 to 16) sits at the out-vector
     ''' angle, minus half the view angle, plus k × view/16 degrees. For 160 that runs from −80° to
-    ''' +70° in 10° steps.
+    ''' +80° in 10° steps.
     ''' </summary>
     Private Function GetVerticalViewArcPolyline(viewAngleDegrees As Integer) As Geometry.Polyline
         Dim viewAngleF As Double = CDbl(viewAngleDegrees)
@@ -1165,7 +1165,7 @@ Public Class Surface
         Dim vertexes As New List(Of Geometry.Point)() From {
             FootPrint.MidPoint
         }
-        For number = 1 To 16
+        For number = 0 To 16
             Dim p As Geometry.Point = FootPrint.MidPoint.Polar(angle, 100)
             vertexes.Add(p)
             angle += angleIncrement.DToR
