@@ -143,8 +143,8 @@ Namespace Elements
             '****************************************************************************************************
             '* The interior and exterior Points are not considered. Only the basics
             '****************************************************************************************************
-            If Not _Interior.Vertexes.Any Then _Interior = Nothing
-            If Not _Exterior.Vertexes.Any Then _Exterior = Nothing
+            If _Interior IsNot Nothing AndAlso Not _Interior.Vertexes.Any Then _Interior = Nothing
+            If _Exterior IsNot Nothing AndAlso Not _Exterior.Vertexes.Any Then _Exterior = Nothing
         End Sub
     End Class
 End Namespace
