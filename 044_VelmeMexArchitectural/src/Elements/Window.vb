@@ -45,7 +45,7 @@ Namespace Elements
 			Get
 				Dim grps As New List(Of aPoint)
 				If Me.TagTextVisible Then grps.Add(New aPoint(Me.TagPoint, Me, aPoint.PointType.TextBoxGrip, -1, Nothing))
-				grps.Add(New aPoint(Me.FromPoint, Me, aPoint.PointType.WallFromPoint, -1, Nothing))
+				grps.Add(New aPoint(Me.FromPoint, Me, aPoint.PointType.WindowFromPoint, -1, Nothing))
 				grps.Add(New aPoint(Me.ToPoint, Me, aPoint.PointType.WindowToPoint, -1, Nothing))
 				Return grps
 			End Get
@@ -264,7 +264,7 @@ Namespace Elements
 				Case ViewTypes3D.Flat
 				    Figures3D.AddRange(Me.GetFlatFigures(d,  selected))
 				Case ViewTypes3D.Plot
-					Dim c As Color = If(Selected, Color.FromArgb(0, 0, 255, 0), Color.FromArgb(100, 0, 0, 200))
+					Dim c As Color = If(Selected, Color.FromArgb(100, 0, 255, 0), Color.FromArgb(100, 0, 0, 200))
 					' The face's base height is the floor elevation plus the wall elevation plus
 					' the window elevation.
 					Dim response1 As vd3DFace = CommonShapes.GetVDFaceFromLine(d, MiddleLine, Floor.Elevation + Wall.Elevation + Elevation, Height, c)
