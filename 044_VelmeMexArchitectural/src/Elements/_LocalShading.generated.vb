@@ -44,7 +44,7 @@ Namespace Elements
         Private _LeftSideTopOverlap As New TDoubleU(0.0, 801, "TO1", "N2", 0, 100, 0.1, "LEFT_SIDEFIN_TOP_OVERLAP", "", True, "Cat_LeftSideFin", SchemaInfo.PropType.Number, True, "")
         Private _LeftSideBottomOverlap As New TDoubleU(0.0, 801, "BO1", "N2", 0, 100, 0.1, "LEFT_SIDEFIN_BOTTOM_OVERLAP", "", True, "Cat_LeftSideFin", SchemaInfo.PropType.Number, True, "")
         Private _RightSideFinFlag As New TBoolean(True, True, "RIGHT_SIDEFIN_FLAG", "", "Cat_RightSideFin", SchemaInfo.PropType.Bool, "YesNo", "")
-        Private _RightSideFinProjection As New TDoubleU(0.5, 801, "P2", "N2", 0, 100, 0.1, "RIGHT_SIDEFIN_PROJECTION", "", True, "Cat_RightSideFin", SchemaInfo.PropType.Number, True, "")
+        Private _RightSideFinProjection As New TDoubleU(0.5, 801, "P2", "N2", 0, 1000, 0.1, "RIGHT_SIDEFIN_PROJECTION", "", True, "Cat_RightSideFin", SchemaInfo.PropType.Number, True, "")
         Private _RightSideFinHorizontalOffset As New TDoubleU(0.0, 801, "L2", "N2", 0, 100, 0.1, "RIGHT_SIDEFIN_HORIZONTAL_OFFSET", "", True, "Cat_RightSideFin", SchemaInfo.PropType.Number, True, "")
         Private _RightSideTopOverlap As New TDoubleU(0.0, 801, "TO2", "N2", 0, 100, 0.1, "RIGHT_SIDEFIN_TOP_OVERLAP", "", True, "Cat_RightSideFin", SchemaInfo.PropType.Number, True, "")
         Private _RightSideBottomOverlap As New TDoubleU(0.0, 801, "BO2", "N2", 0, 100, 0.1, "RIGHT_SIDEFIN_BOTTOM_OVERLAP", "", True, "Cat_RightSideFin", SchemaInfo.PropType.Number, True, "")
