@@ -411,7 +411,7 @@ Public MustInherit Class IFCExporter
         installationProperties.Properties.AddItem("Orientation", wall.NormalizedOrientation.ToString)
         installationProperties.Properties.AddItem(New vdXPropertyIFCQuantity("OrientationAngle", wall.OrientationAngle, vdIFC.UnitTypeEnum.UTEN_PLANEANGLEUNIT))
 
-        installationProperties.Properties.AddItem(New vdXPropertyIFCQuantity("Percentage in ground", wall.GroundPercentage, vdIFC.UnitTypeEnum.UTEN_THERMALTRANSMITTANCEUNIT))
+        installationProperties.Properties.AddItem("Percentage in ground", wall.GroundPercentage.ToString)
         installationProperties.Properties.AddItem(New vdXPropertyIFCQuantity("Elevation", wall.Elevation, vdIFC.UnitTypeEnum.UTEN_LENGTHUNIT))
 
         ' Dimensions
@@ -610,9 +610,9 @@ Public MustInherit Class IFCExporter
 
         ' Dimensions
         Dim dimensions As vdIFCProperties = product.PropertiesGroup.Add("Dimensions")
-        dimensions.Properties.AddItem(New vdXPropertyIFCQuantity("Area", r.Area, vdIFC.UnitTypeEnum.UTEN_LENGTHUNIT))
+        dimensions.Properties.AddItem(New vdXPropertyIFCQuantity("Area", r.Area, vdIFC.UnitTypeEnum.UTEN_AREAUNIT))
         dimensions.Properties.AddItem(New vdXPropertyIFCQuantity("Height", r.Height, vdIFC.UnitTypeEnum.UTEN_LENGTHUNIT))
-        dimensions.Properties.AddItem(New vdXPropertyIFCQuantity("Volume", r.Volume, vdIFC.UnitTypeEnum.UTEN_LENGTHUNIT))
+        dimensions.Properties.AddItem(New vdXPropertyIFCQuantity("Volume", r.Volume, vdIFC.UnitTypeEnum.UTEN_VOLUMEUNIT))
 
     End Sub
 
