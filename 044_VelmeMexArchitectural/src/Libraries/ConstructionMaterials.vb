@@ -155,9 +155,9 @@ Public Class ConstructionMaterials
 
         If lAddSubCategories Then
             For Each subcat In Category.SubCategories
-                ' The recursive call uses the default arguments, so only direct subcategories are
-                ' added, each sorted by Code.
-                mList.AddRange(GetCategoryMaterials(subcat))
+                ' The recursive call passes the same arguments, so all nested subcategories are
+                ' added, each sorted by SortField.
+                mList.AddRange(GetCategoryMaterials(subcat, lAddSubCategories, SortField))
             Next
         End If
 
