@@ -166,7 +166,7 @@ Namespace Libraries
 
             If lAddSubCategories Then
                 For Each subCategory In Category.SubCategories
-                    Ctypes.AddRange(GetCategoryCtypes(subCategory, False, SortField))
+                    Ctypes.AddRange(GetCategoryPrototypeCtypes(subCategory, False, SortField))
                 Next
             End If
 
