@@ -45,9 +45,8 @@ Namespace Rooms
         Public Function Filter(surfaceCoolingTypes As IEnumerable(Of SurfaceCoolingType)) As RoomItems
 
             Dim s = Me.Surfaces.Where(Function(surface) surfaceCoolingTypes.Contains(surface.CoolingType))
-            ' Cooling has no bridge filter, so ThermalBridges is Nothing here and callers must
-            ' check it before enumerating.
-            Return New RoomItems(s, Nothing)
+            ' Cooling has no bridge filter, so ThermalBridges is an empty list here.
+            Return New RoomItems(s, New List(Of ThermalBridge))
 
         End Function
 
