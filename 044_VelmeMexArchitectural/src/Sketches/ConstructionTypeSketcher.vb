@@ -1195,7 +1195,7 @@ Namespace Sketches
 			'add dimensions and dimensiontext for table
 			AddDimensionToDocument(document, p1, p4, 0.3, -PI / 2, "", VdConstDimType.VdDimRotate, "DIM", document.ActiveDimStyle.Name, "")
 			AddDimensionToDocument(document, p2, p2.Polar(0, PLeft), 0.3, PI / 2, "", VdConstDimType.VdDimRotate, "DIM", document.ActiveDimStyle.Name, "")
-			AddDimensionToDocument(document, p3, p3.Polar(PI, PLeft), 0.3, PI / 2, "", VdConstDimType.VdDimRotate, "DIM", document.ActiveDimStyle.Name, "")
+			AddDimensionToDocument(document, p3, p3.Polar(PI, PRight), 0.3, PI / 2, "", VdConstDimType.VdDimRotate, "DIM", document.ActiveDimStyle.Name, "")
 			AddDimensionToDocument(document, p4, p3, 0.3, 0, "", VdConstDimType.VdDimRotate, "DIM", document.ActiveDimStyle.Name, "")
 			AddDimensionToDocument(document, p1, p1.Polar(PI / 2, PBottom), 0.3, -PI, "", VdConstDimType.VdDimRotate, "DIM", document.ActiveDimStyle.Name, "")
 			AddDimensionToDocument(document, p2, p2.Polar(3 * PI / 2, PUp), 0.3, -PI, "", VdConstDimType.VdDimRotate, "DIM", document.ActiveDimStyle.Name, "")
@@ -1278,7 +1278,7 @@ Namespace Sketches
 			pl.PenColor.IsForGround = True
 			If Not (HatchPattern = "") Then
 				pl.HatchProperties = New vdObjects.vdHatchProperties
-				pl.HatchProperties.FillMode = VdConstFill.VdFillModeSolid
+				pl.HatchProperties.FillMode = VdConstFill.VdFillModeHatch
 				pl.HatchProperties.FillBkColor.SystemColor = FillBackColor
 				pl.HatchProperties.FillColor.SystemColor = FillColor
 				Dim hp As vdPrimaries.vdHatchPattern = Document.HatchPatterns.FindName(HatchPattern)
