@@ -218,6 +218,7 @@ Public Class FloorSketch
 				element.UpdateGeometry(Nothing)
 
 				Dim sk = GetPreviewSketch(element)
+				If sk Is Nothing Then Continue For
 
 				' Preview figures are tracked only in _PreviewFigures and never enter _Sketches.
 				' Only ClearPreviewFigures removes them.
@@ -828,7 +829,7 @@ Public Class FloorSketch
 												 Return _Sketches.FirstOrDefault(Function(s) s.Element Is e)
 											 End Function)
 
-		Dim figuresToZoom As List(Of vdFigure) = sketchesToZoom.SelectMany(Function(s) s.Figures).ToList()
+		Dim figuresToZoom As List(Of vdFigure) = sketchesToZoom.Where(Function(s) s IsNot Nothing).SelectMany(Function(s) s.Figures).ToList()
 		If figuresToZoom.Count = 0 Then Exit Sub
 
 		Dim selection As New vdSelection
