@@ -34,6 +34,7 @@ Public Class FloorplanSketcher
   Public Function GetSketch(floorPlan As FloorPlan, Optional for3D As Boolean = False) As Sketch
     Me.currentFloorPlan = floorPlan
     Me.for3D = for3D
+    fileLoadedSuccessfully = False
     AddFloorPlanLayers()
     Dim figures = GetFloorPlanFigures()
     If fileLoadedSuccessfully Then
@@ -102,10 +103,15 @@ Public Class FloorplanSketcher
     If Not File.Exists(currentFloorPlan.Filename) Then Return GetErrorFigures("File not found: " & currentFloorPlan.Filename)
     Dim dc As New vdDocumentComponent()
     fileLoadedSuccessfully = dc.Document.Open(currentFloorPlan.Filename)
+    If Not fileLoadedSuccessfully Then
+      dc.Dispose()
+      Return GetErrorFigures("Unknown error in " & currentFloorPlan.Filename)
+    End If
     Dim figures = GetFigures(dc.Document, currentFloorPlan.LayersFilter.ToList())
 
     ' we need to clone the figures in order to add them to our document
     figures = figures.Select(Function(f) DirectCast(DirectCast(f, vdPrimary).Clone(document), vdFigure)).ToList()
+    dc.Dispose()
     Return figures
   End Function
 
@@ -159,12 +165,14 @@ Public Class FloorplanSketcher
   Private Function GetFiguresFromEmbeddedDrawing() As List(Of vdFigure)
     Dim bytes = currentFloorPlan.GetEmbededPayload()
     If bytes IsNot Nothing Then
-      Dim ms = New MemoryStream(bytes)
+      Using ms = New MemoryStream(bytes)
 
-      Dim dc As New vdDocumentComponent()
-      Dim extension = "." & currentFloorPlan.Filename.Split("."c).Last()
-      fileLoadedSuccessfully = vdxFcnv.ConversionUtilities.LoadFromStream(dc.Document, ms, extension)
-      If fileLoadedSuccessfully Then Return GetFigures(dc.Document, currentFloorPlan.LayersFilter.ToList())
+        Using dc As New vdDocumentComponent()
+          Dim extension = "." & currentFloorPlan.Filename.Split("."c).Last()
+          fileLoadedSuccessfully = vdxFcnv.ConversionUtilities.LoadFromStream(dc.Document, ms, extension)
+          If fileLoadedSuccessfully Then Return GetFigures(dc.Document, currentFloorPlan.LayersFilter.ToList())
+        End Using
+      End Using
     End If
 
     ' A missing payload and a failed load both end in this error box.
@@ -179,14 +187,17 @@ Public Class FloorplanSketcher
 
     fileLoadedSuccessfully = True
 
-    ' One image definition named "FloorPlanImageDrawing" is shared, and its file name or bytes are
-    ' overwritten on each call.
+    ' In 2D one image definition named "FloorPlanImageDrawing" is shared, and its file name or bytes
+    ' are overwritten on each call. In 3D each floor gets its own, suffixed with its floor index.
     Dim imageDef = AddImageDefinition(document)
     If currentFloorPlan.AssociationType = FloorPlan.FloorPlanAssociationType.Linked Then
       imageDef.FileName = currentFloorPlan.Filename
     Else
       Dim bytes = currentFloorPlan.GetEmbededPayload()
-      If bytes Is Nothing Then Return GetErrorFigures("Error decompressing embedded floorplan content")
+      If bytes Is Nothing Then
+        fileLoadedSuccessfully = False
+        Return GetErrorFigures("Error decompressing embedded floorplan content")
+      End If
       imageDef.InternalSetBytes(New ByteArray(currentFloorPlan.GetEmbededPayload()))
     End If
 
@@ -199,9 +210,11 @@ Public Class FloorplanSketcher
 
   Private Function AddImageDefinition(document As vdDocument) As vdImageDef
     Dim imageDefs = document.Model.Entities.Cast(Of vdPrimary).OfType(Of vdImageDef)()
-    Dim result = imageDefs.FirstOrDefault(Function(i) i.Name = "FloorPlanImageDrawing")
+    Dim name = "FloorPlanImageDrawing"
+    If for3D Then name &= "_" & currentFloorPlan.Floor.Building.Floors.IndexOf(currentFloorPlan.Floor)
+    Dim result = imageDefs.FirstOrDefault(Function(i) i.Name = name)
     If result Is Nothing Then
-      result = New vdImageDef(document, "FloorPlanImageDrawing")
+      result = New vdImageDef(document, name)
       document.Model.Entities.AddItem(result)
     End If
 
@@ -215,13 +228,14 @@ Public Class FloorplanSketcher
     Dim name = currentFloorPlan.Filename.Split("|"c)(0)
     Dim pageNumber = CInt(currentFloorPlan.Filename.Split("|"c)(1).ToString()) - 1
     If Not File.Exists(name) Then Return GetErrorFigures("File not found: " & currentFloorPlan.Filename)
-    Dim dc As New vdDocumentComponent()
-    Dim reply As Integer
-    reply = vdxFcnv.ConversionUtilities.openpdf(dc.Document, name, pageNumber)
-    ' openpdf returns 0 on success; every other code is reported as an unknown error.
-    fileLoadedSuccessfully = (reply = 0)
-    If Not fileLoadedSuccessfully Then Return GetErrorFigures("Unknown error in " & name)
-    Return GetFigures(dc.Document, currentFloorPlan.LayersFilter.ToList())
+    Using dc As New vdDocumentComponent()
+      Dim reply As Integer
+      reply = vdxFcnv.ConversionUtilities.openpdf(dc.Document, name, pageNumber)
+      ' openpdf returns 0 on success; every other code is reported as an unknown error.
+      fileLoadedSuccessfully = (reply = 0)
+      If Not fileLoadedSuccessfully Then Return GetErrorFigures("Unknown error in " & name)
+      Return GetFigures(dc.Document, currentFloorPlan.LayersFilter.ToList())
+    End Using
   End Function
 
   ''' <summary>
