@@ -55,6 +55,7 @@ Namespace Sketches
             Dim yRectInitial As Double = 160.0
             Dim table_Point1 As Point = New Point(xRectInitial, yRectInitial)
             Dim table_Point2 As Point = New Point(xRectInitial, yRectInitial)
+            Dim lastRow_Point As Point = table_Point1
             Dim rectW As Double = 30.0
             ' The sketch keeps the window's aspect ratio at a fixed width. A 1.5 x 1.2 m window
             ' gives rectH = 30 * 1.2 / 1.5 = 24, and so a row pitch of rectH +
@@ -228,7 +229,8 @@ Namespace Sketches
                     Dim txtLegend_P2_Hour As Point = table_Point2.PolarDown(5)
                     ' The sub-legend starts 5 units below the sketch corner, and its lines step
                     ' down by defaultHeight + defaultLineSpace = 2.0 + 1.0 = 3 units each.
-                    Me.AddOneDaySubLegend(doc, txtLegend_P2_Hour, Month, DayOfMonth, overhang_npc, FinLeft_npc, FinRight_npc, solarHour, thita_deg, omega_deg, delta_deg, gamma_deg, gamma_s_deg, gamma_z_deg, alpha_deg, defaultHeight, defaultLineSpace)
+                    Me.AddOneDaySubLegend(doc, txtLegend_P2_Hour, Month, DayOfMonth, overhang_npc, FinLeft_npc, FinRight_npc, solarHour, omega_deg, delta_deg, thita_deg, gamma_deg, gamma_s_deg, gamma_z_deg, alpha_deg, defaultHeight, defaultLineSpace)
+                    lastRow_Point = table_Point1
 
                     ' Each sketch advances by rectW + distBetwRectAndSampleRect = 30 + 20 = 50
                     ' units.
@@ -253,7 +255,7 @@ Namespace Sketches
             Loop While solarHour <= 24
 
             ' The legends start distBetwFirstAndLastRect below the corner of the last row.
-            Dim p_start = table_Point1.PolarDown(distBetwFirstAndLastRect)
+            Dim p_start = lastRow_Point.PolarDown(distBetwFirstAndLastRect)
             Me.AddLegend1(doc, p_start, Month, DayOfMonth, Orientation_Enum, Window_W, Window_H, gamma_deg, defaultHeight2, defaultLineSpace)
 
             ' The device legends read fields of _localShading, so they are called only when it is
@@ -450,7 +452,7 @@ Namespace Sketches
 
                     Dim txtLegend_P2_Month As Point = table_Point2.PolarDown(5)
 
-                    Me.AddOneMonthSubLegend(doc, txtLegend_P2_Month, solarMonth, monthDay, Solar_H, overhang_npc, FinLeft_npc, FinRight_npc, thita_deg, omega_deg, delta_deg, gamma_deg, gamma_s_deg, gamma_z_deg, alpha_deg, defaultHeight, defaultLineSpace)
+                    Me.AddOneMonthSubLegend(doc, txtLegend_P2_Month, solarMonth, monthDay, Solar_H, overhang_npc, FinLeft_npc, FinRight_npc, omega_deg, delta_deg, thita_deg, gamma_deg, gamma_s_deg, gamma_z_deg, alpha_deg, defaultHeight, defaultLineSpace)
 
                 Else
                     doc.CreateRectangle(True, "0", VelmeMex.Drawings.Constants.PenColors.ciPENDarkRed, table_Point2.TogPoint, rectW, rectH, VelmeMex.Drawings.Constants.Hatches.ciHT0, 1, VelmeMex.Drawings.Constants.LineTypes.SOLID, 1)
