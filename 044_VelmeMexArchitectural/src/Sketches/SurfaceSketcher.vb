@@ -146,6 +146,10 @@ Public Class SurfaceSketcher
     ' Labels are recoloured too, so the whole focus mark is uniformly green.
     list.ForEach(Sub(f) f.PenColor.SystemColor = Color.FromArgb(0, 255, 0))
 
+    '*** rotate to 3d North  ***
+    Dim rotationMatrix As Matrix = building.Get3dNorthAngleRotationMatrix
+    list.ForEach(Sub(f) f.Transformby(rotationMatrix))
+
     Return list
   End Function
 
@@ -155,6 +159,8 @@ Public Class SurfaceSketcher
     If thermalBridge.AddedBy = Elements.AddedBy.User Then Return list
 
     Dim s = thermalBridge.Polyline.ToVdPolyline(document, Color.FromArgb(0, 255, 0), VdConstLineWeight.vdLw200)
+    '*** rotate to 3d North  ***
+    s.Transformby(building.Get3dNorthAngleRotationMatrix)
     Return {s}
 
   End Function
