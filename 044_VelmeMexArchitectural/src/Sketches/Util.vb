@@ -72,13 +72,13 @@ Namespace Sketches
             Dim vpl As vdPolyline = pl.ToVdPolyline()
             vpl.FilletRadius(h1 / 2)
 
-            Dim d As Double = 10
+            Dim d As Double = d1 / 4
 
             Dim c As New vdCircle(document, cp.TogPoint, d)
 
             Dim p4 As Point = cp.Polar(Math.PI * (3 / 4), d1 / 4)
-            Dim p5 As Point = cp.Polar(-4 * Math.PI, d1 / 4)
-            Dim p6 As Point = cp.Polar(4 * Math.PI, d1 / 4)
+            Dim p5 As Point = cp.Polar(-Math.PI / 4, d1 / 4)
+            Dim p6 As Point = cp.Polar(Math.PI / 4, d1 / 4)
             Dim p7 As Point = cp.Polar(Math.PI * (-3 / 4), d1 / 4)
 
             Dim l1 As New vdLine(document, p4.TogPoint, p5.TogPoint)
