@@ -441,9 +441,6 @@ Namespace SurfaceDiscovery
                 Dim surface As New Surface(AddedBy.SurfaceDiscoverer) With {.Element = wall, .Label = wall.Name, .Tilt = 90, .OuterPolyline = polyline,
                     .ElementType = wall.ConstructionType, .TiltType = SurfaceTiltType.Vertical}
 
-                If wall.ConcretePercentage > 0 AndAlso wall.ConcreteConstructionType IsNot Nothing Then _
-                    result.Add(GetWallConcreteSurface(wall, polylineSegment, surfaceBaseLine))
-
                 ' If more than half the footprint's length lies along a neighbouring building's
                 ' base, the surface borders that building. For example, a 4 m footprint needs over
                 ' 2 m of shared edge.
@@ -451,6 +448,8 @@ Namespace SurfaceDiscovery
                 result.Add(surface)
             Next
 
+            If wall.ConcretePercentage > 0 AndAlso wall.ConcreteConstructionType IsNot Nothing Then _
+                result.Add(GetWallConcreteSurface(wall, polylineSegment, surfaceBaseLine))
             If wall.GroundPercentage > 0 Then result.Add(GetWallGroundSurface(wall, polylineSegment, surfaceBaseLine))
             ' Every strip of this wall, including ground and concrete, gets the same angle:
             ' perpendicular to LeftLine.
