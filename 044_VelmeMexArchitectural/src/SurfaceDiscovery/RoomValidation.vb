@@ -79,7 +79,7 @@ Public Class RoomValidator
         End If
     End Sub
     Public Function GetValidationErrors() As IEnumerable(Of RoomValidationError)
-        Return building.Rooms.SelectMany(Function(r) GetRoomValidationErrors(r))
+        Return building.Rooms.Where(Function(r) r.Polyline IsNot Nothing).SelectMany(Function(r) GetRoomValidationErrors(r))
     End Function
     Private Function GetRoomValidationErrors(room As Room) As IEnumerable(Of RoomValidationError)
         ' ToList evaluates the wall test once per edge. The later Select still creates new error
