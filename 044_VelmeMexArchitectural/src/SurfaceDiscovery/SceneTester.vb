@@ -123,7 +123,7 @@ Namespace SurfaceDiscovery
    ClickBoxPoints(New Point(0, 0, 0, -1, -1), 10, 5, True, True)
    ClickWindowTool()
    Click(0.1, 2)
-   Click(4.9, 2)
+   Click(9.9, 2)
    Click(2, 0.1)
    Click(2, 4.9)
    ClickRoomTool()
