@@ -62,16 +62,16 @@ Public Class frmSurfaceDebugger
     End Sub
 
     ''' <summary>
-    ''' Each document gets its render mode and camera from Init before anything is drawn into it.
+    ''' Each document gets its render mode and camera from Init after its entities are drawn into it.
     ''' </summary>
     Private Sub frmSurfaceViewer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Init(vd1.ActiveDocument)
-        Init(vd2.ActiveDocument)
-        Init(vd3.ActiveDocument)
-
         DrawBuilding()
         DrawFirstPassSurfaces()
         DrawFinalSurfaces()
+
+        Init(vd1.ActiveDocument)
+        Init(vd2.ActiveDocument)
+        Init(vd3.ActiveDocument)
     End Sub
 
     Private Sub DrawBuilding()
@@ -250,6 +250,8 @@ Public Class frmSurfaceDebugger
     Private Sub frmSurfaceViewer_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.F5 Then
             Discover()
+            DrawFirstPassSurfaces()
+            DrawFinalSurfaces()
 
         End If
     End Sub
