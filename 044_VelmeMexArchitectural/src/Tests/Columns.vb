@@ -60,7 +60,7 @@ Public Class Columns
     Dim col As Column = CType(bld.Elements(0), Column)
     Assert.AreEqual(ct.ConstructionType, col.ConstructionType)
     ' The first column placed is named C1. The Greek expectation shows it as Κ1.
-    Dim columnName As String = "C1"
+    Dim columnName As String = SimpleLocalization.L("C1", "Κ1")
     Assert.AreEqual(columnName, col.Name)
     VelmeMex.Tests.Util.AssertDoublesAreEqual(bld.ToolSettings.ColumnHeight, col.Height, 1 / 1000)
   End Sub
