@@ -118,7 +118,7 @@ Partial Public Class ArrowTool
                 Dim insertionPoint As New Point(DirectCast(document.ActiveLayOut.ActiveAction, VectorDraw.Professional.Actions.ActionManager).OrthoPoint)
                 ' With True, Copy returns a command that can be undone. Copy with False, below,
                 ' returns nothing that is raised.
-                Dim cutCommand As ArchElementCommand = Copier.Copy(_Building, _Building.ActiveFloor.Selection, _ExtraTools, True)
+                Dim cutCommand As ArchElementCommand = Copier.Copy(_Building, _Building.ActiveFloor.Selection, _ExtraTools, True, insertionPoint)
                 If cutCommand IsNot Nothing Then
                     cutCommand.RedrawVD = False
                     cutCommand.RedrawGrips = False
@@ -262,6 +262,7 @@ Partial Public Class ArrowTool
                 ' Removing the handlers ends the form's references to this tool's handler methods.
                 RemoveHandler af.PreviewModificationsTabular, AddressOf PreviewArrayTabular_Handler
                 RemoveHandler af.PreviewFlagChanged, AddressOf PreviewFlagChanged_Handler
+                af.Dispose()
             Case "arraypolar"
                 Dim af As New UI.frmGetArrayParameters(Me._language, UI.frmGetArrayParameters.ViewType.Polar,
                         _ExtraTools.GetArrayCommandDefaultParameters(_Building.ActiveFloor.Selection))
@@ -281,6 +282,7 @@ Partial Public Class ArrowTool
                 End If
                 RemoveHandler af.PreviewModificationsPolar, AddressOf PreviewArrayPolar_Handler
                 RemoveHandler af.PreviewFlagChanged, AddressOf PreviewFlagChanged_Handler
+                af.Dispose()
 
 
             Case "horizontalalignleft"
