@@ -105,7 +105,7 @@ Partial Public Class ArrowTool
     Private Sub PreviewMove_Handler(elements As List(Of Element), parameters As DisplacementParameters)
         Dim previewElementsList As New List(Of Element)
 
-        If elements IsNot Nothing AndAlso parameters.FromPoint IsNot Nothing AndAlso parameters.ToPoint IsNot Nothing Then
+        If elements IsNot Nothing AndAlso parameters IsNot Nothing AndAlso parameters.FromPoint IsNot Nothing AndAlso parameters.ToPoint IsNot Nothing Then
 
             Dim copiedElements = CopyUtil.GetCopy(elements)
 
@@ -149,7 +149,7 @@ Partial Public Class ArrowTool
         Dim reasonsForForbid = ReasonsForForbiddenModification(_Building.ActiveFloor.Selection)
         If reasonsForForbid.Count > 0 Then
             Dim addinText = Concat(reasonsForForbid, vbCrLf)
-            MsgBox(_Strings.LocalizedString("SelectionCannotBeMirrored") + vbCrLf + addinText,
+            MsgBox(forbiddenMessage + vbCrLf + addinText,
                    MsgBoxStyle.Exclamation)
             Return False
         End If
