@@ -515,14 +515,18 @@ Namespace Tools
                         End If
                         Me.ActionDraw(vdAction, result.Figures.ToArray)
                     ElseIf _MouseDownPoint.TopMostElement.HasMoveConstraints Then
-                        ' The constrained preview is given every element under the press point,
-                        ' not just the topmost one.
-                        result.Figures = _ExtraTools.GetMoveConstrainedActionDrawFigures(_MouseDownPoint.Elements, _MouseDownPoint, currentPoint)
+                        ' The constrained preview is given only the elements being moved.
+                        result.Figures = _ExtraTools.GetMoveConstrainedActionDrawFigures(_ElementsToMove, _MouseDownPoint, currentPoint)
                         Me.ActionDraw(vdAction, result.Figures.ToArray)
-                    ElseIf _Building.ActiveFloor.Selection.Count = 1 AndAlso TypeOf _Building.ActiveFloor.Selection.Single Is Skylight Then
-                        Dim SelSkLight As Skylight = CType(_Building.ActiveFloor.Selection.Single, Skylight)
-                        Dim Figures = Tools.RoofTool.GetMoveSkylightPreview(_vd, _MouseDownPoint, currentPoint, SelSkLight)
-                        Me.ActionDraw(vdAction, Figures.ToArray)
+                    ElseIf TypeOf _MouseDownPoint.TopMostElement Is Skylight Then
+                        Dim SelSkLight As Skylight = CType(_MouseDownPoint.TopMostElement, Skylight)
+                        If SelSkLight.Roof IsNot Nothing Then
+                            Dim Figures = Tools.RoofTool.GetMoveSkylightPreview(_vd, _MouseDownPoint, currentPoint, SelSkLight)
+                            Me.ActionDraw(vdAction, Figures.ToArray)
+                        ElseIf SelSkLight.Slab IsNot Nothing Then
+                            Dim Figures = Tools.SlabTool.GetMoveSkylightPreview(_vd, _MouseDownPoint, currentPoint, SelSkLight)
+                            Me.ActionDraw(vdAction, Figures.ToArray)
+                        End If
                     ElseIf (TypeOf _MouseDownPoint.TopMostElement Is Room) Then
                         result.Figures = Tools.RoomTool.GetMovePreview(_vd, _MouseDownPoint, currentPoint, CType(_MouseDownPoint.TopMostElement, Room))
                         Me.ActionDraw(vdAction, result.Figures.ToArray)
