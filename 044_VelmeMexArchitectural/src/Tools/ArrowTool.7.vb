@@ -288,14 +288,14 @@ Partial Public Class ArrowTool
                     ' already locked. All rooms on the floor are added below regardless of domain.
                     For Each el In _Building.GetFloorElements(_Building.ActiveFloor)
                         If el.Domain = Element.Domains.Architectural OrElse el.Domain = Element.Domains.Annotation Then
-                            changes.Add(New UndoableChange(el, "Locked", True, False, Nothing, ""))
+                            changes.Add(New UndoableChange(el, "Locked", True, el.Locked, Nothing, ""))
                         End If
 
                     Next
 
                     For Each el In _Building.Rooms
                         If el.Floor Is _Building.ActiveFloor Then
-                            changes.Add(New UndoableChange(el, "Locked", True, False, Nothing, ""))
+                            changes.Add(New UndoableChange(el, "Locked", True, el.Locked, Nothing, ""))
                         End If
                     Next
 
