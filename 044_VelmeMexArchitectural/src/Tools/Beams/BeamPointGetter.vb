@@ -107,9 +107,8 @@ Friend Class BeamPointGetter
         If point.SnappedWall IsNot Nothing Then
             beamPolyline = GetPolylineFromSnappedWall()
         ElseIf point.SnappedColumnsCouple IsNot Nothing Then
-            ' The column-couple outline uses the building's default beam thickness, not
-            ' constructionType.
-            beamPolyline = point.SnappedColumnsCouple.GetBeamPolyline(point, building.DefaultValues.BeamConstructionType.Thickness)
+            ' The column-couple outline uses the thickness of constructionType.
+            beamPolyline = point.SnappedColumnsCouple.GetBeamPolyline(point, constructionType.Thickness)
         End If
         beamPolyline?.WithZ(building.ActiveFloor.Elevation)
         Return beamPolyline
