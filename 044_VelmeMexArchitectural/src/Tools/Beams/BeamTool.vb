@@ -226,6 +226,7 @@ Public Class BeamTool
         Dim res As ConstructionType = Nothing
         Dim frmBrowseConTypes = New UI.ConstructionTypes.frmBrowseConTypes(building.ConstructionTypes, selected, building.ConstructionTypesUsages, units, language)
         If frmBrowseConTypes.ShowDialog() = DialogResult.OK Then res = frmBrowseConTypes.ConstructionType
+        frmBrowseConTypes.Dispose()
         Return res
     End Function
 
