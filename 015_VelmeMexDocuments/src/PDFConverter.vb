@@ -64,9 +64,6 @@ Public Class PDFConverter
     Public Shared Sub ProduceAndShow(document As Document, Optional filename As String = "", Optional watermark As String = "")
         Dim writer As New PDFConverter(watermark)
 
-        ' GetTempFileName creates the .tmp file. Changing the extension yields a different,
-        ' unused path.
-        If String.IsNullOrWhiteSpace(filename) Then filename = System.IO.Path.GetTempFileName.Replace(".tmp", ".pdf")
         filename = writer.Write(document, filename)
 
         If String.IsNullOrWhiteSpace(filename) Then Exit Sub
