@@ -40,6 +40,30 @@ Public Class FileHashTableTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The index is written and read back in the invariant culture, so a second run under a
+    ''' culture whose time separator is a dot (Finnish) loads the first run's hash dates.
+    ''' </summary>
+    <TestMethod>
+    Public Sub IndexLoadsAgainUnderFinnishCulture()
+        Dim root = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(root)
+        Dim culture = System.Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("fi-FI")
+            File.WriteAllText(Path.Combine(root, "a.txt"), "a")
+            Dim log As Action(Of String, ConsoleColor?) = Sub(m, c) Console.WriteLine(m)
+            FileHashTable.From(root, log)
+
+            Dim table = FileHashTable.From(root, log)
+
+            Assert.IsTrue(table.Entries.Single(Function(e) e.Path.EndsWith("a.txt")).HashDate.HasValue)
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = culture
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
 End Class
 
 End Namespace
