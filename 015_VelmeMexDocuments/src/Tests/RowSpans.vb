@@ -26,5 +26,25 @@ Namespace Tests
 
     End Sub
 
+    ''' <summary>
+    ''' A cell spanning two rows that starts in column 2, after a cell two columns wide, stays in
+    ''' column 2 in the next row: after that row's own cells B and C.
+    ''' </summary>
+    <TestMethod()> Public Sub RowSpannedCellKeepsItsColumnInTheNextRow()
+
+        Dim tbl As New Table(15, 3)
+        tbl.AddCell("A", Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Top, 2, 1)
+        tbl.AddCell("S", Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Top, 1, 2)
+        Dim b = tbl.AddCell("B")
+        Dim c = tbl.AddCell("C")
+
+        Dim cells = tbl.Rows(1).GetAllCells(tbl)
+
+        Assert.AreSame(b, cells(0))
+        Assert.AreSame(c, cells(1))
+        Assert.IsTrue(cells(2).RowSpanned)
+
+    End Sub
+
 End Class
 End Namespace
