@@ -180,7 +180,7 @@ Namespace Libraries
         Public Function GetConstructionType(code As String) As ConstructionType
             ' The match ignores case. A type whose Code is Nothing, or a Nothing argument, throws
             ' here.
-            Dim m = ConstructionTypes.GetItem(Function(c) c.Code.ToLowerInvariant = code.ToLower)
+            Dim m = ConstructionTypes.GetItem(Function(c) c.Code.ToLowerInvariant = code.ToLowerInvariant)
             Return m
         End Function
         Public Function GetCTypeFavorite(c As ConstructionType) As Favorite(Of ConstructionType)
