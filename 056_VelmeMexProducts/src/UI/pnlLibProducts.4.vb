@@ -548,7 +548,7 @@ Namespace UI
 		End Sub
 
 		Private Sub UrlAdd()
-			Dim editor As New UrlEditor(Application.Current.Language, New VelmeMex.Models.Url)
+			Using editor As New UrlEditor(Application.Current.Language, New VelmeMex.Models.Url)
 			If editor.ShowDialog = Windows.Forms.DialogResult.OK Then
 				Dim url As VelmeMex.Models.Url = editor.Url(True)
 				Const msg As String = ""
@@ -557,9 +557,10 @@ Namespace UI
 				RaiseEvent DataChanged(cmd, Me)
 				Me._xurls.SetSource(Me.ActiveTable.Urls)
 			End If
+			End Using
 		End Sub
 		Private Sub UrlEdit()
-			Dim editor As New UrlEditor(Application.Current.Language, Me.ActiveURL)
+			Using editor As New UrlEditor(Application.Current.Language, Me.ActiveURL)
 			If editor.ShowDialog = Windows.Forms.DialogResult.OK Then
 				Dim l As New List(Of UndoableChange)
 				' Each change is read as (property name, B, C). C goes in the new-value slot and B
@@ -574,6 +575,7 @@ Namespace UI
 				RaiseEvent DataChanged(cmd, Me)
 				Me._xurls.SetSource(Me.ActiveTable.Urls)
 			End If
+			End Using
 		End Sub
 
 	End Class
