@@ -535,7 +535,7 @@ Partial Public Class pnlLibSwitchgearMaterials
     Private Sub EditURL()
         If _ActiveCategory Is Nothing Then Exit Sub
 
-        Dim ue As New UrlEditor(Application.Current.Language, _UrlList.ActiveURL)
+        Using ue As New UrlEditor(Application.Current.Language, _UrlList.ActiveURL)
         If ue.ShowDialog = DialogResult.OK Then
             Dim cmd As Command = Nothing
             Dim ucList As New List(Of UndoableChange)
@@ -552,6 +552,7 @@ Partial Public Class pnlLibSwitchgearMaterials
             _UrlList.UpdateSourceData()
             RaiseEvent DataChanged(cmd, Me)
         End If
+        End Using
     End Sub
 
     Private Sub UrlClipCopy(lcut As Boolean)
