@@ -293,6 +293,7 @@ Public MustInherit Class FormsApplication
         If frm.ShowDialog() = DialogResult.Yes Then
             Dim send As New frmSendErrorReports(New List(Of ErrorReport) From {report})
             send.ShowDialog()
+            send.Dispose()
         End If
     End Sub
 
