@@ -64,6 +64,28 @@ Public Class PrintSettingsTests
     End Sub
 
     ''' <summary>
+    ''' Auto fit of a sketch drawn in millimetres (the board dimensioning's unit): without a form the
+    ''' net area is the paper less 5 mm, so on A4 landscape a sketch 100 x 50 mm fills its 287 mm width.
+    ''' </summary>
+    <TestMethod>
+    Public Sub AutoFit_InMillimetres_FillsTheNetArea()
+        Dim doc = (New VectorDraw.Professional.Components.vdDocumentComponent).Document
+        doc.Model.Entities.AddItem(New vdLine(doc, New gPoint(0, 0, 0), New gPoint(100, 50, 0)))
+        Dim settings As New Settings With {.Scale = 1, .PaperWidth = 297, .PaperHeight = 210}
+
+        Using host As New Form, panel As New pnlEditPrintSettings(doc, settings, DUnit.Milimeter, formOption:=False, applyWaterMarksIfNeeded:=False)
+            host.Controls.Add(panel)
+            host.Show()
+            Application.DoEvents()
+            Dim autoFit = CType(panel.Controls.Find("CheckAutoFit", True)(0), CheckBox)
+            autoFit.Checked = False
+            autoFit.Checked = True
+            Dim line = panel.FullDocument.Model.Entities.OfType(Of vdLine).Single(Function(l) l.Layer.Name = "Document")
+            Assert.AreEqual(287, Math.Abs(line.EndPoint.x - line.StartPoint.x), 0.01)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The plan's PDF, written as the floor plan's PDF export writes it, is at the chosen scale: at
     ''' 1/50 on A3 a 10 m wall is 200 mm (566.93 pt) long on the page.
     ''' </summary>
