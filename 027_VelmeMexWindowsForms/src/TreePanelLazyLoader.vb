@@ -37,6 +37,7 @@ Public MustInherit Class TreePanelLazyLoader
         ' Initialize runs on every request.
         Dim p = panels.SingleOrDefault(Function(panel) panel.GetType Is panelLazyLoader.PanelType)
         If p Is Nothing Then
+            If panelLazyLoader.Create Is Nothing Then Return Nothing
             p = panelLazyLoader.Create()
             postCreateAction(p)
             panels.Add(p)
