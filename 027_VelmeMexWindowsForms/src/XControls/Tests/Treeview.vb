@@ -112,6 +112,12 @@ Namespace XControls.Tests
       tree.SelectedNode = tree.Nodes(1)
     End Sub
 
+    ''' <summary> Tests that a key part whose prefix differs in letter case still gives its ID.
+    ''' </summary>
+    <TestMethod> Public Sub GetIDFromKey_PrefixInOtherCase()
+      Assert.AreEqual(42L, VelmeMex.WindowsForms.Treeview.GetIDFromKey("c:", ":", "P:7#C:42"))
+    End Sub
+
   End Class
 
   ''' <summary>
