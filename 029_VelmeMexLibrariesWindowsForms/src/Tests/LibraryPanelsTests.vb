@@ -88,6 +88,21 @@ Public Class LibraryPanelsTests
     End Sub
 
     ''' <summary>
+    ''' Closing the engineer dialog with its close box discards the edits, as Cancel does.
+    ''' </summary>
+    <TestMethod, Timeout(120000)>
+    Public Sub EditEngineerClosedWithCloseBoxDiscardsEdits()
+        Dim eng As New Engineer With {.Firstname = "Maria"}
+        Using frm As New frmEditEngineer(eng)
+            frm.Show()
+            CType(frm.Controls.Find("TextFirstname", True).Single(), TextBox).Text = "Anna"
+            Assert.AreEqual("Anna", eng.Firstname)
+            frm.Close()
+            Assert.AreEqual("Maria", eng.Firstname)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The descriptions library: the user's descriptions.lib is seeded from the supplied library on
     ''' first use, a description added in the panel is saved to it.
     ''' </summary>
