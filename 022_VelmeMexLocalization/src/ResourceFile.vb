@@ -243,6 +243,7 @@ Public Class ResourceFile
                 For Each File In diResourceFolder.GetFiles(SearchPattern)
                     ret.Add(File.FullName)
                 Next
+                Exit For
             End If
         Next
         Return ret
