@@ -622,8 +622,8 @@ Partial Public Class XGrid
             ' Translations are keyed by the lower-cased language name. When a translations
             ' dictionary is present, the resource manager is never consulted, even for a
             ' missing key.
-            If _Translations.ContainsKey(_Language.ToLower) AndAlso
-               _Translations(_Language.ToLower).ContainsKey(key) Then
+            If _Translations.ContainsKey(_Language.ToLowerInvariant) AndAlso
+               _Translations(_Language.ToLowerInvariant).ContainsKey(key) Then
                 Return _Translations(_Language.ToLowerInvariant)(key)
             End If
 
