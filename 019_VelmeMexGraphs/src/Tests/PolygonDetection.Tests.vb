@@ -42,6 +42,19 @@ Namespace Tests
             Assert.AreEqual(2, list.Count)
         End Sub
 
+        ''' <summary>
+        ''' A detector solved a second time finds the same polygons again.
+        ''' </summary>
+        <TestMethod()> Public Sub Case3SolvedTwice()
+            Dim pd As New PolygonDetector
+            Dim lines = (New Geometry.Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
+            lines.Add(Line.FromCenter(New Point(5, 5), 10, 0))
+            pd.Solve(lines)
+            Dim list = pd.Solve(lines)
+
+            Assert.AreEqual(2, list.Count)
+        End Sub
+
         <TestMethod()> Public Sub Case4()
             Dim pd As New PolygonDetector
             Dim lines = (New Geometry.Box(Point.Zero, 10, 10)).ToPolyline.LineSegments
