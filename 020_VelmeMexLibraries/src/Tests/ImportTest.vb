@@ -12,5 +12,15 @@ Public Class ImportTest
         ' inconclusive, since the list is not checked.
         Assert.Inconclusive()
     End Sub
+
+    ''' <summary>
+    ''' A trailing separator gives an empty column past the last property, which is ignored.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub LineWithTrailingSeparator()
+        Dim m = New Importer().GetObjectFromLine(Of Material)("2;""Solid brick"";1800;0,81;840;")
+        Assert.AreEqual("Solid brick", m.Name)
+        Assert.AreEqual(840.0, m.SpecificHeat)
+    End Sub
 End Class
 End Namespace
