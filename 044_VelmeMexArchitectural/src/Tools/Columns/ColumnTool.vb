@@ -409,6 +409,7 @@ Public Class ColumnTool
         If frmBrowseConTypes.ShowDialog() = DialogResult.OK Then
             conType = frmBrowseConTypes.ConstructionType
         End If
+        frmBrowseConTypes.Dispose()
         Return conType
     End Function
 
