@@ -308,6 +308,7 @@ Partial Public Class WallTool
             If frm.ShowDialog = DialogResult.OK Then
                 NewConType = frm.ConstructionType
             End If
+            frm.Dispose()
         End If
 
         Return NewConType
