@@ -389,6 +389,7 @@ Public Class RoofTool
         If form.ShowDialog = Windows.Forms.DialogResult.OK Then
             con = form.ConstructionType
         End If
+        form.Dispose()
         Return con
     End Function
 
