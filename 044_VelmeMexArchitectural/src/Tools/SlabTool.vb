@@ -651,6 +651,7 @@ Namespace Tools
             Dim C As ConstructionType = Nothing
             Dim Form As New frmBrowseConTypes(building.ConstructionTypes, selected, building.ConstructionTypesUsages, units, language)
             If Form.ShowDialog = DialogResult.OK Then C = Form.ConstructionType
+            Form.Dispose()
             Return C
         End Function
 
