@@ -189,6 +189,7 @@ Public Class SlabToolset
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             ct = frm.ConstructionType
         End If
+        frm.Dispose()
         Return ct
     End Function
     Public Shared Function ChangeConType(slab As Slab, building As Building, units As Units, language As String) As Undo.Command
