@@ -148,9 +148,7 @@ Namespace Libraries
 
             If lAddSubCategories Then
                 For Each subCategory In Category.SubCategories
-                    ' Passing False limits this to direct subcategories; deeper levels are not
-                    ' collected.
-                    Ctypes.AddRange(GetCategoryCtypes(subCategory, False, SortField))
+                    Ctypes.AddRange(GetCategoryCtypes(subCategory, lAddSubCategories, SortField))
                 Next
             End If
 
@@ -166,7 +164,7 @@ Namespace Libraries
 
             If lAddSubCategories Then
                 For Each subCategory In Category.SubCategories
-                    Ctypes.AddRange(GetCategoryPrototypeCtypes(subCategory, False, SortField))
+                    Ctypes.AddRange(GetCategoryPrototypeCtypes(subCategory, lAddSubCategories, SortField))
                 Next
             End If
 
