@@ -21,5 +21,19 @@ Namespace Tests
     Assert.IsTrue(ac.All(Function(ct) ct.WallColor = Global.VelmeMex.Architectural.WallColor.Light))
   End Sub
 
+  <TestMethod()> Public Sub CategoryMaterialsWithSubcategories_TakesEveryLevel()
+    ' Masonry > Bricks > Hollow bricks, one material in each.
+    Dim library As New Libraries.ConstructionMaterials()
+    Dim masonry As New MaterialsCategory(1, "Masonry"), bricks As New MaterialsCategory(2, "Bricks"), hollow As New MaterialsCategory(3, "Hollow bricks")
+    masonry.SubCategories.Add(bricks)
+    bricks.SubCategories.Add(hollow)
+    library.Categories.Add(masonry)
+    library.Materials.Add(New ConstructionMaterial With {.Category = masonry, .Code = "M1"})
+    library.Materials.Add(New ConstructionMaterial With {.Category = bricks, .Code = "B1"})
+    library.Materials.Add(New ConstructionMaterial With {.Category = hollow, .Code = "H1"})
+
+    Assert.AreEqual("M1, B1, H1", String.Join(", ", library.GetCategoryMaterials(masonry, True).Select(Function(m) m.Code)))
+  End Sub
+
 End Class
 End Namespace
