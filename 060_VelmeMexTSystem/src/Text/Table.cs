@@ -426,8 +426,8 @@ namespace VelmeMex.TSystem.Text
         if (options.AddColumnHeaders)
           allItemsInColumn.Add(Header);
 
-        // Max throws if every cell is null and no header is measured.
-        this.Width = allItemsInColumn.Where(v => v != null).Max(v => v.Length);
+        // Null cells are skipped; the header counts only when headers are shown.
+        this.Width = allItemsInColumn.Where(v => v != null).Select(v => v.Length).DefaultIfEmpty(0).Max();
       }
     }
   }
