@@ -16,8 +16,7 @@ namespace VelmeMex.TSystem.Xml
 
     /// <summary>
     /// Lines are compared by position after the XML is beautified, so an inserted line shifts every
-    /// later line. Only the common length is compared, and extra trailing lines in one file go
-    /// unnoticed.
+    /// later line. Extra trailing lines in one file make the files differ.
     /// </summary>
     public Comparison(string fileA, string fileB, string[] ignoreLinesThatContain = null, bool stopOnFirstDiff = true)
     {
@@ -53,7 +52,7 @@ namespace VelmeMex.TSystem.Xml
         }
       }
 
-      AreIdentical = !diffResults.Any();
+      AreIdentical = !diffResults.Any() && aLines.Length == bLines.Length;
     }
 
     public StringDiffResult DiffResult
