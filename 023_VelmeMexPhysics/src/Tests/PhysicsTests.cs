@@ -32,5 +32,15 @@ namespace VelmeMex.Physics.Tests
             Assert.IsFalse(Sun.GetPosition(38, 172, 3, 0).SunHasRisenOverTheHorizon);
             Assert.IsNull(Sun.GetTime(Sun.EventType.SunRise, 80, 23.7, 30, 172, Sun.TimeType.Solar));
         }
+
+        /// <summary>
+        /// Cold dry air holding 2 g/kg has its dew point below freezing, about -7.5 °C from the
+        /// below-freezing fit; the above-freezing fit would give about -8.6 °C.
+        /// </summary>
+        [TestMethod]
+        public void DewPointBelowFreezing()
+        {
+            Assert.AreEqual(-7.46, Psychrometry.DewPoint(0.002), 0.01);
+        }
     }
 }
