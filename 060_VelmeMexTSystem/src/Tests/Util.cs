@@ -79,6 +79,23 @@ released his own recordings, and performed in more than 39 countries.
         }
 
         [TestMethod]
+        public void StringDifferencesExtraLine()
+        {
+            var diff = "first line".DiffWith("first line" + System.Environment.NewLine + "second line");
+
+            Assert.IsFalse(diff.AreEqual);
+            Assert.AreEqual(1, diff.LineIndexDiff);
+        }
+
+        [TestMethod]
+        public void SplitByKeepsQuotedFieldWithoutSeparator()
+        {
+            // A quoted field holding no separator is a whole field, so the fields after it keep
+            // their places.
+            Assert.IsTrue("1,\"TROX AH\",AH-0".SplitBy(',').SequenceEqual(new[] { "1", "\"TROX AH\"", "AH-0" }));
+        }
+
+        [TestMethod]
         public void StringIntegerExtraction()
         {
             Assert.IsTrue("BF-001 φωτιστικό 1200x300".ExtractIntegers().SequenceEqual(new int[]{1, 1200, 300}));
