@@ -1106,7 +1106,7 @@ Public MustInherit Class pnlStartPage
     'The Greek heating program has two videos in English that must be displayed
     Private Async Function GetExtraEnglishVideosForGreekHeating(client As HttpClient) As Task(Of IEnumerable(Of VideoTutorial))
         Dim url = $"https://www.vendor.example/api/videos/HeatingDesign/en"
-        Dim jsonRaw = Await client.GetAsync(url).Result.Content.ReadAsStringAsync()
+        Dim jsonRaw = Await (Await client.GetAsync(url)).Content.ReadAsStringAsync()
         Dim lst = JsonConvert.DeserializeObject(Of List(Of VideoTutorial))(jsonRaw)
         'Keep just two videos...
         Return lst.Where(Function(v) v.YoutubeID = "gqVSiqeV-K8" OrElse v.YoutubeID = "S8Fc9yjwmsw")
