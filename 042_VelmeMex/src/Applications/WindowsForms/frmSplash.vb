@@ -8,7 +8,9 @@ Public Class frmSplash
         InitializeComponent()
         LabelTitle.Text = Application.Current.Label
         ' The image path is resolved against the executable's folder.
-        BackgroundImage = Image.FromFile(IO.Path.Combine(IO.Path.GetDirectoryName(Assembly.GetEntryAssembly.Location), "splash-background.jpg"))
+        Using loadedImage As Image = Image.FromFile(IO.Path.Combine(IO.Path.GetDirectoryName(Assembly.GetEntryAssembly.Location), "splash-background.jpg"))
+            BackgroundImage = New Bitmap(loadedImage)
+        End Using
 
         Dim Version As Version = Assembly.GetEntryAssembly.GetName.Version
 
