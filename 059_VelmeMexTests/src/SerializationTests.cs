@@ -67,6 +67,24 @@ namespace VelmeMex.Tests {
             tester.TestAllBadFiles(GetAllBadProjectFiles());
         }
 
+        /// <summary>
+        /// An error report opens as the project it carries, and its file stays as it was.
+        /// </summary>
+        [TestMethod]
+        public void ErrorReportOpensAsItsProject() {
+            var app = (VelmeMex.Applications.MainForms.FormsApplication)VelmeMex.Applications.Application.Current;
+            var project = (VelmeMex.DataTypes.ISerializable)app.GetNewProject();
+            var report = new VelmeMex.ErrorReporting.ErrorReport(new InvalidOperationException("Test failure"),
+                Compression.CompressToBase64(XMLSerializer.Serialize(project)));
+            report.Save();
+            var text = System.IO.File.ReadAllText(report.File);
+            var result = VelmeMex.Projects.Project.OpenProjectResult.UnknownError;
+            var opened = app.OpenProject(report.File, ref result);
+            Assert.IsNotNull(opened);
+            Assert.AreEqual(project.guid, ((VelmeMex.DataTypes.ISerializable)opened).guid);
+            Assert.AreEqual(text, System.IO.File.ReadAllText(report.File));
+        }
+
         private string[] GetAllProjectFiles() {
             // When this folder is missing, every project-file test runs over an empty list and
             // passes.
