@@ -315,8 +315,10 @@ Namespace Elements
 
     Public Function ApplyTo(surface As Surface) As IEnumerable(Of UndoableChange)
       If surface.FinShading Is Nothing Then
-        ' Me itself becomes the surface's shading, not a copy.
-        Return {New UndoableChange(surface, "FinShading", Me, Nothing, "")}
+        ' The surface receives a copy bound to it, not Me itself.
+        Dim res As New FinShading(surface)
+        SetValuesTo(res)
+        Return {New UndoableChange(surface, "FinShading", res, Nothing, "")}
       Else
         Return ApplyTo(surface.FinShading)
       End If
