@@ -110,15 +110,15 @@ Namespace Tools
         End Function
 
         ''' <summary>
-        ''' For each string part with N elements, names part1 to partN are expected. With RAD1 and
-        ''' RAD3, N is 2, so RAD2 is reported.
+        ''' For each string part whose highest number is N, names part1 to partN are expected. With
+        ''' RAD1 and RAD3, N is 3, so RAD2 is reported.
         ''' </summary>
         Public Function GetNameNumberingGaps() As IEnumerable(Of String)
             Dim gaps As New List(Of String)
             Dim names = (From e In Me.building.Elements Select e.Name).ToList
 
             For Each n In (From ne In names Select ne.GetStringPart).Distinct.ToList
-                For i = 1 To (From e In Me.building.Elements Where e.Name.GetStringPart = n Order By e.Name).ToList.Count
+                For i = 1 To (From e In Me.building.Elements Where e.Name.GetStringPart = n Select e.Name.GetInteger).Max
                     If Not names.Contains($"{n}{i}") Then
                         gaps.Add($"Name numbering gap: {n}{i}")
                     End If
