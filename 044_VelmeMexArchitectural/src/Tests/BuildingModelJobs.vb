@@ -64,6 +64,21 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub RenamedWalls_NamingChecksAndNewNamesFollowTheHighestNumber()
+      DrawBoxOfWalls()
+      Dim walls = bld.Elements.OfType(Of Wall).ToList
+      Dim prefix = VelmeMex.TSystem.StringExtensions.GetStringPart(New Labeler(bld).GetNewWallName)
+      ' Walls numbered 2, 3 and 5, and one whose name has no number.
+      walls(0).Name = prefix & "2"
+      walls(1).Name = prefix & "3"
+      walls(2).Name = prefix & "5"
+      walls(3).Name = "Stair wall"
+      Assert.AreEqual($"Name numbering gap: {prefix}1|Name numbering gap: {prefix}4",
+                      String.Join("|", New Labeler(bld).GetNameNumberingGaps))
+      Assert.AreEqual(prefix & "6", New Labeler(bld).GetNewWallName)
+    End Sub
+
+    <TestMethod>
     Public Sub ColumnBetweenTwoSlabs_SpansTheGap()
       ClickSlabTool()
       ClickBoxPoints(New Geometry.Box(New Geometry.Point(0, 0), New Geometry.Point(5, 5)), connect:=False)
