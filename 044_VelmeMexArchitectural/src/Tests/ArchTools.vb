@@ -68,6 +68,17 @@ Public Class ArchTools
 		Assert.IsFalse(sketch.Figures.OfType(Of VectorDraw.Professional.vdFigures.vdText).Any, symbol.File)
 	End Sub
 
+	''' <summary>
+	''' A dimension whose measure line lies below its points: the extension lines run down to the
+	''' measure line and stop 0.05 short of it.
+	''' </summary>
+	<TestMethod>
+	Public Sub DimensionWithNegativeOffset_ExtensionLinesStopShortOfTheMeasureLine()
+		Dim d As New Elements.Dimension("D1", bld.ActiveFloor, New Point(0, 0), New Point(4, 0), -1, Nothing, "", 2, 0.2)
+		Assert.AreEqual(-0.95, d.RightExtensionLine.ToPoint.Y, 0.000001)
+		Assert.AreEqual(-0.95, d.LeftExtensionLine.ToPoint.Y, 0.000001)
+	End Sub
+
 End Class
 
 End Namespace
