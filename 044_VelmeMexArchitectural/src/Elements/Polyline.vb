@@ -255,7 +255,7 @@ Public Class Polyline
         UpdateGeometry()
     End Sub
     Public Overrides Function IsPointInside(p As Point, Optional Threshold As Double = 0.05) As Boolean
-        If Not BoundingBox.IsPointInside(p) Then Return False
+        If Not BoundingBox.IsPointInside(p, Threshold) Then Return False
         ' A hatched polyline is hit anywhere in its area; an unhatched one only within Threshold
         ' of an edge.
         If HatchPattern.Trim <> "" Then
