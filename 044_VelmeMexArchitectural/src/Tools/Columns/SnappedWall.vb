@@ -243,9 +243,11 @@ Namespace Tools.Columns
     Private Function GetOpeningOwnerChanges(wallToBeDeleted As Wall, wallsToBeAdded As IEnumerable(Of Wall)) As IEnumerable(Of UndoableChange)
       Return wallToBeDeleted.GetOpenings.Select(
         Function(o)
-          ' First throws for an opening whose midpoint lies on neither new wall, such as one
-          ' inside the column gap.
-          Dim openingOwnerWall = wallsToBeAdded.First(Function(w) w.MiddleLine.PointOnLine(o.MiddleLine.MidPoint))
+          ' An opening whose midpoint lies on neither new wall, such as one inside the column gap,
+          ' goes to the new wall with the nearest end.
+          Dim openingOwnerWall = If(wallsToBeAdded.FirstOrDefault(Function(w) w.MiddleLine.PointOnLine(o.MiddleLine.MidPoint)),
+            wallsToBeAdded.OrderBy(Function(w) Math.Min(w.MiddleLine.FromPoint.Distance2D(o.MiddleLine.MidPoint),
+                                                         w.MiddleLine.ToPoint.Distance2D(o.MiddleLine.MidPoint))).First)
           Return New UndoableChange(o, NameOf(o.Wall), openingOwnerWall)
         End Function
         )
