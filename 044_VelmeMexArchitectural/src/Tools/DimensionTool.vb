@@ -116,8 +116,8 @@ Class DimensionTool
         Me.SetCursor(VelmeMex.Drawings.CursorType.Cross)
         Me._MouseCursor = VelmeMex.Drawings.CursorType.LeftPointer
         Me._Points.Clear()
-        ' Walls are cached here for the wall-face test in GetCurrentPoint. ResetTool does not
-        ' reload them.
+        ' Walls are cached here for the wall-face test in GetCurrentPoint. ResetTool also
+        ' reloads them.
         Me._Walls = _Building.GetWalls(_Building.ActiveFloor)
 
     End Sub
@@ -334,6 +334,7 @@ Class DimensionTool
 
     Private Sub ResetTool()
         _Points.Clear()
+        Me._Walls = _Building.GetWalls(_Building.ActiveFloor)
         If Not LastAddedDimension Is Nothing Then
             ' After an undo or redo, the reference is dropped if the dimension is no longer in the
             ' building.
