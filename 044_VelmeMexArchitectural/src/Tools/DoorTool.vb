@@ -681,7 +681,7 @@ Namespace Tools
             Dim d As New Elements.Door(_Building.ActiveFloor, dName, _FromPoint, _ToPoint, DoorHeight, DoorElevation, DoorOpeningType, dt, _CurWall, _Building.ToolSettings.AddOpeningTag, _Building.ToolSettings.OpeningsTagTextHeight)
             ch.Add(UndoableChange.AddToList(d, _Building.Elements))
 
-            Return New AddElementsCommand(ch, _Strings.LocalizedString("AddDoorGoNearWall"))
+            Return New AddElementsCommand(ch, _Strings.LocalizedString("AddNewDoor"))
         End Function
         ''' <summary>
         ''' After raising the command the steps are reset, but the tool stays active so further
@@ -1035,18 +1035,18 @@ Namespace Tools
                 Properties.AddRange({"d1", "d2", "d3", "d4"})
             End If
 
+            If VelmeMex.Applications.Application.Current.Id = 27 Then
+                Properties.Remove("Umax")
+                Properties.Remove("UmaxCategoryName")
+                Properties.Add("Gw")
+            End If
+
             proGrid.Initialize(Properties, True)
 
             If Selection.Count = 1 Then
                 proGrid.Properties("U_mode_IndexName").ButtonImage = Utils.GetImage("Common\binoculars_16.png")
                 proGrid.Properties("U_mode_IndexName").EditorType = VelmeMex.WindowsForms.PropertiesGrid.EditorTypes.Button
                 proGrid.Properties("U_mode_IndexName").UnboundValue = Door.U_mode_IndexName
-            End If
-
-            If VelmeMex.Applications.Application.Current.Id = 27 Then
-                Properties.Remove("Umax")
-                Properties.Remove("UmaxCategoryName")
-                Properties.Add("Gw")
             End If
 
             proGrid.Properties("DoorType").Category = "Cat_General"
@@ -1130,7 +1130,7 @@ Namespace Tools
             Dim gWallType As PopupGallery = DirectCast(Me._Toolset.GetTool("DoorOpeningTypes"), VelmeMex.WindowsForms.Toolsets.PopupGallery)
             gWallType.Items.Clear()
 
-            For Each t As Elements.OpeningType In _Building.OpeningTypes
+            For Each t As Elements.OpeningType In _Building.OpeningTypes.Where(Function(o) OpeningTypeFilter.Invoke(o)).ToList
                 If t.Type = OpeningType.SubType.Door Then
                     Dim txt() As String = {t.Code, t.Name, "U: " & t.U.ToString("N3")}
                     If _ToolProperties.SimpleConstructionAndOpeningTypes Then txt = {t.Code, t.Name, (t.InitialWidth.ToString("N2")) & " x " & (t.InitialHeight.ToString("N2")) & " " & Units.GetUnitDescription(_units.Unit_Length)}
