@@ -66,9 +66,9 @@ Public Class Generic
                 Delimiter = ", "
         End Select
         ' With DecimalPlaces 3 under a "." culture, (1.5, 2) gives "1.500, 2.000".
-        Dim t As String = p.x.ToString("N" & DecimalPlaces) & Delimiter &
-                          p.y.ToString("N" & DecimalPlaces)
-        If ShowZ Then t += Delimiter & p.z.ToString("N" & DecimalPlaces)
+        Dim t As String = p.x.ToString("F" & DecimalPlaces) & Delimiter &
+                          p.y.ToString("F" & DecimalPlaces)
+        If ShowZ Then t += Delimiter & p.z.ToString("F" & DecimalPlaces)
         Return t
     End Function
 
@@ -95,7 +95,11 @@ Public Class Generic
     Public Shared Function GetDeleteElementCommand(Building As Elements.Building, e As Elements.Element) As DeleteElementsCommand
         Dim Changes As New List(Of UndoableChange)
         ' The element itself is always removed first; the changes below only clear links to it.
-        Changes.Add(UndoableChange.RemoveFromList(e, Building.Elements))
+        If e.GetType = GetType(Elements.Room) Then
+            Changes.Add(UndoableChange.RemoveFromList(e, CType(Building.Rooms, IList)))
+        Else
+            Changes.Add(UndoableChange.RemoveFromList(e, Building.Elements))
+        End If
         If TypeOf e Is Wall Then
             Dim w As Wall = e
             If w.ConnectedFrom IsNot Nothing Then
