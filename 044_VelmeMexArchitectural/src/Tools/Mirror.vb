@@ -233,7 +233,7 @@ Public Class Mirror
             ' mirrored box in place.
             If tmpAngle < 0 Then
                 pt.Y += text.BoundingBox.Height
-            Else
+            ElseIf tmpAngle > 0 Then
                 pt.Y -= text.BoundingBox.Height
             End If
 
