@@ -113,6 +113,12 @@ Public Class Mover
             Return cmd
         End If
     End Function
+
+    Private Function GetMoveChanges(ByVal elements As List(Of Element), ByVal fromPoint As aPoint, ByVal toPoint As aPoint) As IEnumerable(Of UndoableChange)
+        Dim cmd As ModifyElementsCommand = GetMovedPointCommand(elements, fromPoint, toPoint)
+        If cmd Is Nothing Then Return Enumerable.Empty(Of UndoableChange)()
+        Return cmd.Changes
+    End Function
 #Region "Align"
 
     ''' <summary>
@@ -127,7 +133,7 @@ Public Class Mover
         ' looks for the host wall in the selection, never finds it here.
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot minLeft).
-            SelectMany(Function(e) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(-(e.BoundingBox.Left - minLeft.BoundingBox.Left), 0)).Changes).
+            SelectMany(Function(e) GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(-(e.BoundingBox.Left - minLeft.BoundingBox.Left), 0))).
             ToList()
         ' The description lists every element's name, anchors included.
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
@@ -140,7 +146,7 @@ Public Class Mover
         Dim maxRight As Element = elements.OrderByDescending(Function(e) e.BoundingBox.Right).ElementAtOrDefault(0)
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot maxRight).
-            SelectMany(Function(e) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(maxRight.BoundingBox.Right - e.BoundingBox.Right, 0)).Changes).
+            SelectMany(Function(e) GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(maxRight.BoundingBox.Right - e.BoundingBox.Right, 0))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("HorizontalAlignRight")} {names}"
@@ -153,7 +159,7 @@ Public Class Mover
         Dim bounds As New Box
         elements.ForEach(Sub(el) bounds.ExpandToInclude(el.BoundingBox))
         Dim changes As List(Of UndoableChange) = elements.
-            SelectMany(Function(e) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Center.X, 0), New aPoint(bounds.Center.X, 0)).Changes).
+            SelectMany(Function(e) GetMoveChanges(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Center.X, 0), New aPoint(bounds.Center.X, 0))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("HorizontalAlignCenter")} {names}"
@@ -165,7 +171,7 @@ Public Class Mover
         Dim maxTop As Element = elements.OrderByDescending(Function(e) e.BoundingBox.Top).ElementAtOrDefault(0)
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot maxTop).
-            SelectMany(Function(e) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(0, -(e.BoundingBox.Top - maxTop.BoundingBox.Top))).Changes).
+            SelectMany(Function(e) GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(0, -(e.BoundingBox.Top - maxTop.BoundingBox.Top)))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("VerticalAlignTop")} {names}"
@@ -176,7 +182,7 @@ Public Class Mover
         Dim bounds As New Box
         elements.ForEach(Sub(el) bounds.ExpandToInclude(el.BoundingBox))
         Dim changes As List(Of UndoableChange) = elements.
-            SelectMany(Function(e) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Center.Y), New aPoint(0, bounds.Center.Y)).Changes).
+            SelectMany(Function(e) GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Center.Y), New aPoint(0, bounds.Center.Y))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("VerticalAlignCenter")} {names}"
@@ -188,7 +194,7 @@ Public Class Mover
         Dim minBottom As Element = elements.OrderBy(Function(e) e.BoundingBox.Bottom).ElementAtOrDefault(0)
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot minBottom).
-            SelectMany(Function(e) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(0, minBottom.BoundingBox.Bottom - e.BoundingBox.Bottom)).Changes).
+            SelectMany(Function(e) GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, 0), New aPoint(0, minBottom.BoundingBox.Bottom - e.BoundingBox.Bottom))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("VerticalAlignBottom")} {names}"
@@ -202,8 +208,7 @@ Public Class Mover
             Where(Function(e) e IsNot maxTop).
             OrderByDescending(Function(e) e.BoundingBox.Top).
             SelectMany(Function(e, i)
-                           Dim deltax = maxTop.BoundingBox.Left - e.BoundingBox.Left
-                           Return GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Top), New aPoint(deltax, e.BoundingBox.Top)).Changes
+                           Return GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Top), New aPoint(0, maxTop.BoundingBox.Top - delta * (i + 1)))
                        End Function).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
@@ -220,7 +225,7 @@ Public Class Mover
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot maxTop AndAlso e IsNot minBottom).
             OrderByDescending(Function(e) e.BoundingBox.Top).
-            SelectMany(Function(e, i) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Center.Y), New aPoint(0, maxTop.BoundingBox.Center.Y - delta * (i + 1))).Changes).
+            SelectMany(Function(e, i) GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Center.Y), New aPoint(0, maxTop.BoundingBox.Center.Y - delta * (i + 1)))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("VerticalDistributeCenter")} {names}"
@@ -234,7 +239,7 @@ Public Class Mover
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot maxTop AndAlso e IsNot minBottom).
             OrderByDescending(Function(e) e.BoundingBox.Top).
-            SelectMany(Function(e, i) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Bottom), New aPoint(0, maxTop.BoundingBox.Bottom - delta * (i + 1))).Changes).
+            SelectMany(Function(e, i) GetMoveChanges(New List(Of Element) From {e}, New aPoint(0, e.BoundingBox.Bottom), New aPoint(0, maxTop.BoundingBox.Bottom - delta * (i + 1)))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("VerticalDistributeBottom")} {names}"
@@ -251,7 +256,7 @@ Public Class Mover
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot minLeft AndAlso e IsNot maxRight).
             OrderBy(Function(e) e.BoundingBox.Left).
-            SelectMany(Function(e, i) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Left, 0), New aPoint(minLeft.BoundingBox.Left + delta * (i + 1), 0)).Changes).
+            SelectMany(Function(e, i) GetMoveChanges(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Left, 0), New aPoint(minLeft.BoundingBox.Left + delta * (i + 1), 0))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("HorizontalDistributeLeft")} {names}"
@@ -265,7 +270,7 @@ Public Class Mover
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot minLeft AndAlso e IsNot maxRight).
             OrderBy(Function(e) e.BoundingBox.Left).
-            SelectMany(Function(e, i) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Center.X, 0), New aPoint(minLeft.BoundingBox.Center.X + delta * (i + 1), 0)).Changes).
+            SelectMany(Function(e, i) GetMoveChanges(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Center.X, 0), New aPoint(minLeft.BoundingBox.Center.X + delta * (i + 1), 0))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("HorizontalDistributeCenter")} {names}"
@@ -280,7 +285,7 @@ Public Class Mover
         Dim changes As List(Of UndoableChange) = elements.
             Where(Function(e) e IsNot minLeft AndAlso e IsNot maxRight).
             OrderBy(Function(e) e.BoundingBox.Right).
-            SelectMany(Function(e, i) GetMovedPointCommand(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Right, 0), New aPoint(minLeft.BoundingBox.Right + delta * (i + 1), 0)).Changes).
+            SelectMany(Function(e, i) GetMoveChanges(New List(Of Element) From {e}, New aPoint(e.BoundingBox.Right, 0), New aPoint(minLeft.BoundingBox.Right + delta * (i + 1), 0))).
             ToList()
         Dim names As String = String.Join(",", elements.Select(Function(e) e.Name))
         Dim desc As String = $"{_strings.LocalizedString("HorizontalDistributeRight")} {names}"
