@@ -26,8 +26,8 @@ Namespace Tools
 
       Private Shared Function IsTagVisibilityChange(change As UndoableChange) As Boolean
          ' NameOf yields "TagTextVisible", which also matches the property name on windows.
-         Return (change.DataObject.GetType().IsAssignableFrom(GetType(Door)) Or
-            change.DataObject.GetType().IsAssignableFrom(GetType(Window))) AndAlso
+         Return (GetType(Door).IsAssignableFrom(change.DataObject.GetType()) Or
+            GetType(Window).IsAssignableFrom(change.DataObject.GetType())) AndAlso
             change.PropertyName = NameOf(Door.TagTextVisible)
       End Function
 
