@@ -296,7 +296,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
     Private Sub cmDistance_TextChanged(ByVal NewText As String)
         If _lChangeByCode Then Exit Sub
         If _Points.Count > 0 Then
-            If IsNumeric(NewText) Then
+            If IsNumeric(NewText) AndAlso IsNumeric(_ContextMenu.Items("cmnuAngle").Text) Then
                 ' The angle box holds degrees. Example: last point (0,0), angle 90 and distance 2
                 ' give a point near (0,2).
                 Dim dAngle As Double = Angle.DToR(_ContextMenu.Items("cmnuAngle").Text)
@@ -347,7 +347,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
     Private Sub cmAngle_TextChanged(ByVal NewText As String)
         If _lChangeByCode Then Exit Sub
         If _Points.Count > 0 Then
-            If IsNumeric(NewText) Then
+            If IsNumeric(NewText) AndAlso IsNumeric(_ContextMenu.Items("cmnuDistance").Text) Then
                 Dim dAngle As Double = Angle.DToR(NewText)
                 Dim ptXY As VectorDraw.Geometry.gPoint = _Points(_Points.Count - 1).TogPoint.Polar(dAngle, CDbl(_ContextMenu.Items("cmnuDistance").Text))
                 _lChangeByCode = True
