@@ -281,8 +281,13 @@ Public Class RectangleTool : Implements ITool
         Dim ret As New List(Of vdFigure)
 
         Dim bx As New Global.VelmeMex.Geometry.Box(Rectangle.BoundingBox)
-        ' The move preview applies the grip type of the point where the drag started.
-        bx.Modify(DownPoint.Type, CurrentPoint)
+        ' The move preview applies the grip type of the point where the drag started, or moves the
+        ' whole box when that point is not a grip.
+        If DownPoint.IsGrip Then
+            bx.Modify(DownPoint.Type, CurrentPoint)
+        Else
+            bx.Displace(DownPoint, CurrentPoint)
+        End If
         ret.Add(bx.ToPolyline.ToVdPolyline(vd.BaseControl.ActiveDocument, Color.Blue, VdConstLineWeight.vdLW_0, Geometry.Polyline.ClosedFlagArgument.Closed))
 
         Return ret
