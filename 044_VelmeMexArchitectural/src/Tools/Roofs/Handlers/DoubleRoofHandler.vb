@@ -202,7 +202,7 @@ Namespace Tools.Roofs.Handlers
         Private Sub MouseUp_FirstPointClicked_WaitingForIntermediatePerimeterPoint(point As Point)
             ' Closing needs a snapped point equal to the first vertex. A click that merely lands
             ' near it without snapping adds a new vertex.
-            If TypeOf point Is SnappedPoint AndAlso point.Equals2D(ClickedPoints.First(), 0.001) Then
+            If ClickedPoints.Count > 2 AndAlso TypeOf point Is SnappedPoint AndAlso point.Equals2D(ClickedPoints.First(), 0.001) Then
                 PerimeterSelected(ClickedPoints.ToArray())
             Else
                 tool.ClickedPoints.Add(point)
@@ -254,14 +254,15 @@ Namespace Tools.Roofs.Handlers
                 Return
             End If
 
-            Dim elev As New frmEditRoofElevation(newRoof)
-            If Not UnitTestsUtil.InUnitTests AndAlso elev.ShowDialog() <> DialogResult.OK Then
-                Reset()
-            Else
-                newRoof.AddZ(elev.GetExtraElevation())
-                AddRoof(newRoof)
-                ClickedPoints.Clear()
-            End If
+            Using elev As New frmEditRoofElevation(newRoof)
+                If Not UnitTestsUtil.InUnitTests AndAlso elev.ShowDialog() <> DialogResult.OK Then
+                    Reset()
+                Else
+                    newRoof.AddZ(elev.GetExtraElevation())
+                    AddRoof(newRoof)
+                    ClickedPoints.Clear()
+                End If
+            End Using
         End Sub
 
         ''' <summary>
@@ -352,7 +353,7 @@ Namespace Tools.Roofs.Handlers
             Dim projectedCutPolyline As Geometry.Polyline = cutPolyline.ProjectOn(plane)
             Dim ridgeEdge As Line = GetEdge(Me.ridge, cutPolyline).GetReversed()
             Return New RoofFace(projectedCutPolyline.Points,
-                        New Edge(ridgeEdge, (90 - tool.Slope1Degrees).DToR()))
+                        New Edge(ridgeEdge, (90 - GetSlopeDegrees(plane.PointC)).DToR()))
         End Function
 
         ''' <summary>
