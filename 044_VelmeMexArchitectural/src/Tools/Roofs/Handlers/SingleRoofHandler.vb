@@ -157,7 +157,7 @@ Namespace Tools.Roofs.Handlers
     Private Sub MouseUp_FirstPerimeterPointClicked_WaitingForIntermediatePerimeterPoint(ByVal point As Point)
       ' The closing click is not added to ClickedPoints, because the closed polyline already joins
       ' the last point back to the first.
-      If TypeOf point Is SnappedPoint AndAlso point.Equals2D(ClickedPoints.First, 0.001) Then
+      If ClickedPoints.Count > 2 AndAlso TypeOf point Is SnappedPoint AndAlso point.Equals2D(ClickedPoints.First, 0.001) Then
         finishedPerimeter = New Geometry.Polyline(True, ClickedPoints.ToArray)
         snapper.ClearTries()
         currentPhase = Phase.PerimeterFinished_WaitingToSelectLowestSegment
@@ -174,13 +174,14 @@ Namespace Tools.Roofs.Handlers
       Dim roof As Roof = BuildRoof(point)
       If roof Is Nothing Then Return
 
-      Dim form As frmEditRoofElevation = New frmEditRoofElevation(roof)
-      If UnitTestsUtil.InUnitTests OrElse form.ShowDialog = DialogResult.OK Then
-        roof.AddZ(form.GetExtraElevation)
-        AddRoof(roof)
-      Else
-        Reset()
-      End If
+      Using form As frmEditRoofElevation = New frmEditRoofElevation(roof)
+        If UnitTestsUtil.InUnitTests OrElse form.ShowDialog = DialogResult.OK Then
+          roof.AddZ(form.GetExtraElevation)
+          AddRoof(roof)
+        Else
+          Reset()
+        End If
+      End Using
     End Sub
 
     ''' <summary>
