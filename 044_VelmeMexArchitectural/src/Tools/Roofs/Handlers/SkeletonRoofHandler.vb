@@ -139,7 +139,7 @@ Namespace Tools.Roofs.Handlers
             Dim edges = Edge.FromPolyline(offsetPolyline, slope)
             Dim skeleton = New StraightSkeleton.Skeleton(edges)
             If Not skeleton.skeleton() Then
-                Return Nothing
+                Return New List(Of RoofFace)
             End If
             Dim outputFaces = skeleton.GetOutputFaces.ToList
             ' Each skeleton output face becomes one roof face, tied to its source edge.
