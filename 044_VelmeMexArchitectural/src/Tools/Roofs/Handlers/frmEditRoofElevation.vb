@@ -94,11 +94,14 @@ Public Class frmEditRoofElevation
         ' Keeps the assignments below from re-entering ValueChanged and recomputing the offset
         ' from a field other than the one the user edited.
         changeByCode = True 'flow control
-        For Each n In otherControls
-            ' A result outside the field's Minimum or Maximum makes the Value setter throw.
-            n.Value = CDec(n.Tag) + CDec(extraElevation)
-        Next
-        changeByCode = False 'flow control
+        Try
+            For Each n In otherControls
+                ' A result outside the field's Minimum or Maximum makes the Value setter throw.
+                n.Value = CDec(n.Tag) + CDec(extraElevation)
+            Next
+        Finally
+            changeByCode = False 'flow control
+        End Try
 
     End Sub
 
