@@ -122,9 +122,8 @@ Public Class SlabToolset
         otGallery.PreviewColumns = 3
         otGallery.Items.Clear()
         otGallery.Items.AddRange(otgds.Select(Function(ot) GetOpeningTypeGalleryItem(ot)))
-        ' First throws when the building has no opening type with a glass pane, so the toolset
-        ' cannot be built without one.
-        otGallery.Value = otgds.First
+        ' When the building has no opening type with a glass pane, no value is selected.
+        otGallery.Value = otgds.FirstOrDefault
         Return otGallery
     End Function
     Private Function GetOpeningTypeGalleryItem(c As OpeningType) As PopupGallery.GalleryItem
@@ -184,12 +183,12 @@ Public Class SlabToolset
         Dim ct As ConstructionType = Nothing
 
         ' Present a new form for the user to select one existing construction type that applies to slabs.
-        Dim frm As New UI.ConstructionTypes.frmBrowseConTypes(building.ConstructionTypes, selected, building.ConstructionTypesUsages, units, language)
-        ' Any result other than OK, including closing the dialog, returns Nothing.
-        If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-            ct = frm.ConstructionType
-        End If
-        frm.Dispose()
+        Using frm As New UI.ConstructionTypes.frmBrowseConTypes(building.ConstructionTypes, selected, building.ConstructionTypesUsages, units, language)
+            ' Any result other than OK, including closing the dialog, returns Nothing.
+            If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                ct = frm.ConstructionType
+            End If
+        End Using
         Return ct
     End Function
     Public Shared Function ChangeConType(slab As Slab, building As Building, units As Units, language As String) As Undo.Command
