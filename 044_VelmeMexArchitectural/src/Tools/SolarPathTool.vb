@@ -80,7 +80,7 @@ Namespace Tools
 
 		Public ReadOnly Property Name As String Implements ITool.Name
 			Get
-				Return "DoorTool"
+				Return "SolarPathTool"
 			End Get
 		End Property
 
