@@ -168,6 +168,7 @@ Public Class SymbolTool : Implements ITool
       If Not UnitTestsUtil.InUnitTests AndAlso frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
         initialSymbol = frm.SelectedSymbol
       End If
+      frm.Dispose()
       SetSelectedSymbol(initialSymbol)
 
       _selectedSymbolButton.Image = initialSymbol.GetThumb32
@@ -246,6 +247,7 @@ ShowSymbolDialog:
       _selectedSymbolButton.Caption = $"{dlg.SelectedSymbol.Name} {dlg.SelectedSymbol.Title}"
       RaiseEvent UpdateVisualisedToolset(_selectedSymbolButton, False)
     End If
+    dlg.Dispose()
     Exit Sub
 
 ParseInsertionCommand:
@@ -310,7 +312,7 @@ ParseInsertionCommand:
         _symbolScale = System.Math.Max(scaleNumericUpDown.Min, _symbolScale)
         _symbolScale = System.Math.Min(scaleNumericUpDown.Max, _symbolScale)
         scaleNumericUpDown.Value = _symbolScale
-        RaiseEvent UpdateVisualisedToolset(_Toolset.GetTool($"SymbolRotation"), False)
+        RaiseEvent UpdateVisualisedToolset(_Toolset.GetTool($"SymbolScale"), False)
         document.Redraw(True)
         Return
       ElseIf KeyCode = Keys.Subtract Then
@@ -318,7 +320,7 @@ ParseInsertionCommand:
         _symbolScale = System.Math.Max(scaleNumericUpDown.Min, _symbolScale)
         _symbolScale = System.Math.Min(scaleNumericUpDown.Max, _symbolScale)
         scaleNumericUpDown.Value = _symbolScale
-        RaiseEvent UpdateVisualisedToolset(_Toolset.GetTool($"{Name}.Scale"), False)
+        RaiseEvent UpdateVisualisedToolset(_Toolset.GetTool($"SymbolScale"), False)
         document.Redraw(True)
         Return
       End If
