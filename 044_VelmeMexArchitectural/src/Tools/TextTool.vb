@@ -319,9 +319,9 @@ Namespace Tools
                 Case ActionType.None
                 Case ActionType.SelectInsertionPoint
                     If e.Button = MouseButtons.Left Then
-                        ' This overload reads the point from the layout's active action and
-                        ' applies no grid snapping.
-                        _Point1 = GetCurrentPoint(_currentAction)
+                        ' The point is read from the layout's active action and is snapped to
+                        ' the grid when grid snapping is on.
+                        _Point1 = GetCurrentPoint(CType(document.ActiveLayOut.ActiveAction, vdApp.ActionManager))
                         Dim text As String = "SampleText"
                         ' InputBox returns an empty string on Cancel. In that case no text is
                         ' added and the tool stays in point selection.
