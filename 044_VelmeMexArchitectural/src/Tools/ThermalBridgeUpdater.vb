@@ -43,7 +43,7 @@ Namespace Tools
         End Function
 
         Private Function GetRoofFacesAbove(thermalBridge as ThermalBridge) As RoofFace()
-            Dim roofFaces As RoofFace() = roof.Faces.Where(Function(f) f.ToPolyline.Includes(thermalBridge.BottomLine)).ToArray()
+            Dim roofFaces As RoofFace() = roof.Faces.Where(Function(f) f.ToPolyline.Includes(thermalBridge.FromLine.ToPoint()) OrElse f.ToPolyline.Includes(thermalBridge.ToLine.ToPoint())).ToArray()
             Return roofFaces
         End Function
 
@@ -68,7 +68,7 @@ Namespace Tools
             ' Horizontal bridges yield no change at all, not even the Name change.
             If thermalBridge.IsHorizontal Then Exit Function
 
-            ' Only faces whose outline includes the whole bottom line are tried for the end
+            ' Only faces whose outline includes at least one end point are tried for the end
             ' points.
             Dim roofFaces As RoofFace() = GetRoofFacesAbove(thermalBridge)
             Dim points As Point() = {thermalBridge.FromLine.ToPoint(), thermalBridge.ToLine.ToPoint()}
