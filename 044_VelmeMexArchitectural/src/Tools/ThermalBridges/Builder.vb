@@ -54,7 +54,8 @@ Class Builder
     End Function
 
     Private Function GetNewVerticalThermalBridge() As ThermalBridge
-        ' Single throws unless exactly one point was picked.
+        ' A vertical bridge needs exactly one point. Any other count gives Nothing.
+        If points.Length <> 1 Then Return Nothing
         Dim pt = points.Single
         If pt.Element Is Nothing Then Return Nothing
 
@@ -143,6 +144,7 @@ Class Builder
     Private Function GetNewHorizontalThermalBridgeAutoLength() As ThermalBridge
         ' Auto length uses the picked face itself as the exterior line, so exactly one point is
         ' required.
+        If points.Length <> 1 Then Return Nothing
         Dim pt = points.Single
         If pt.Element Is Nothing Then Return Nothing
 
