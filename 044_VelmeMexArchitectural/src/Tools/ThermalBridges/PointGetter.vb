@@ -43,8 +43,8 @@ Friend Class PointGetter
                                ).ToArray
 
         Dim columnLines = (From column In columns
-                           From segment In column.Bottom.LineSegments
-                           Select New SnapLine(column, segment)
+                           From segment In GetColumnExteriorLineSegments(column, wallLines)
+                           Select segment
                           ).ToArray
 
         Return columnLines
