@@ -900,6 +900,10 @@ Namespace Tools.ThermalBridges
             _orientation = If(_frmSelectThermalBridge.SelectedBridge.Type = "Vertical",
                              Orientation.Vertical,
                              Orientation.Horizontal)
+            _Building.ToolSettings.ThermalBridgeType = If(_orientation = Orientation.Vertical, "Vertical", "Horizontal")
+            CType(_Toolset.GetTool("BridgeVertical"), OptionButton).Checked = _orientation = Orientation.Vertical
+            CType(_Toolset.GetTool("BridgeHorizontal"), OptionButton).Checked = _orientation = Orientation.Horizontal
+            clickedPoints.Clear()
 
             Dim HorElevBottom = CType(_Toolset.GetTool("HorElevBottom"), OptionButton)
             Dim HorElevTop = CType(_Toolset.GetTool("HorElevTop"), OptionButton)
