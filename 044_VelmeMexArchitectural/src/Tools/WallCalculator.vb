@@ -21,10 +21,12 @@ Namespace Tools
             ' Wall-local frame: X runs from 0 to the wall length, Y is absolute elevation from the
             ' wall base to its top. This lets ground elevations be used directly as Y.
             _rectangle = New Global.VelmeMex.Geometry.Box(sourceWall.Floor.Elevation + sourceWall.Elevation + sourceWall.Height, sourceWall.Floor.Elevation + sourceWall.Elevation, 0, sourceWall.Length)
-            Dim startPoint As Point = _rectangle.BottomLeft.WithX(-SidesMargin).WithY(-3.5)
+            ' The box reaches from 3.5 below the wall base (or below 0, if lower) to 0.5 above the
+            ' wall top (or above its height, if higher), so ground near 0 or near the wall falls in.
+            Dim startPoint As Point = _rectangle.BottomLeft.WithX(-SidesMargin).WithY(Math.Min(-3.5, _rectangle.Bottom - 3.5))
             ' The box is built once, so changing SidesMargin after construction has no effect on
             ' it or on GroundLevelLine.
-            _extendsBox = New Global.VelmeMex.Geometry.Box(startPoint, sourceWall.Length + SidesMargin * 2, sourceWall.Height + 4)
+            _extendsBox = New Global.VelmeMex.Geometry.Box(startPoint, sourceWall.Length + SidesMargin * 2, Math.Max(sourceWall.Height, _rectangle.Top) + 0.5 - startPoint.Y)
         End Sub
         ''' <summary>
         ''' Ground line through the two end levels, stretched past the wall ends to the sides of
@@ -77,28 +79,28 @@ Namespace Tools
         End Property
         Public ReadOnly Property LeftIntersection As Point
             Get
-                Return GroundLevelLine.GetIntersection(_rectangle.LeftLine)
+                Return GroundLevelLine?.GetIntersection(_rectangle.LeftLine)
             End Get
         End Property
         Public ReadOnly Property RightIntersection As Point
             Get
-                Return GroundLevelLine.GetIntersection(_rectangle.RightLine)
+                Return GroundLevelLine?.GetIntersection(_rectangle.RightLine)
             End Get
         End Property
         Public ReadOnly Property BottomIntersection As Point
             Get
-                Return GroundLevelLine.GetIntersection(_rectangle.BottomLine)
+                Return GroundLevelLine?.GetIntersection(_rectangle.BottomLine)
             End Get
         End Property
         Public ReadOnly Property TopIntersection As Point
             Get
-                Return GroundLevelLine.GetIntersection(_rectangle.TopLine)
+                Return GroundLevelLine?.GetIntersection(_rectangle.TopLine)
             End Get
         End Property
 
         Public Function GetGroundContactPolyline(Optional extraLengthTop As Double = 0, Optional extraLengthBottom As Double = 0) As Geometry.Polyline
             Dim wallPolyline As Geometry.Polyline = _rectangle.Elongated(extraLengthTop, extraLengthBottom).ToPolyline
-            If GroundLevelLine Is Nothing Then Return Nothing
+            If GroundLevelLine Is Nothing Then Return If(GroundLeft >= _rectangle.Top AndAlso GroundRight >= _rectangle.Top, wallPolyline, Nothing)
             ' The first piece from CutBy is taken as the buried part and the last as the exposed
             ' part. GetRemainingWallPolyline relies on the same order, so both must change
             ' together.
