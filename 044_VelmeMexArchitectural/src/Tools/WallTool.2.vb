@@ -202,9 +202,11 @@ Partial Public Class WallTool
                     b.Caption = GetConcretePercentageButtonText()
                     RaiseEvent UpdateVisualisedToolset(b, False)
                 End If
+                frm.Dispose()
             Case "EditCompositeWallSettings".ToLowerInvariant
                 Dim frm As New UI.frmCompositeWallSettings(_Building)
                 frm.ShowDialog()
+                frm.Dispose()
             Case "beforeundo", "beforeredo"
 
             ' Points collected before the undo or redo may refer to walls that changed, so drawing
