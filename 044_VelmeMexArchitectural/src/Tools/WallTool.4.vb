@@ -341,7 +341,7 @@ Namespace Tools
         Private Sub Distance_EnterPressed()
             If _ChangeByCode Then Exit Sub
             If _Points.Count = 1 Then
-                If IsNumeric(_CMDist.Text) Then
+                If IsNumeric(_CMDist.Text) AndAlso IsNumeric(_CMAngle.Text) Then
                     Dim pt As Point = _Points(0).Polar(Angle.DToR(CType(_CMAngle.Text, Double), False), CType(_CMDist.Text, Double))
                     ' Guarded so that echoing the result into X,Y does not re-enter
                     ' XY_TextChanged.
@@ -370,7 +370,7 @@ Namespace Tools
         Private Sub Angle_EnterPressed()
             If _ChangeByCode Then Exit Sub
             If _Points.Count = 1 Then
-                If IsNumeric(_CMAngle.Text) Then
+                If IsNumeric(_CMAngle.Text) AndAlso IsNumeric(_CMDist.Text) Then
                     Dim pt As Point = _Points(0).Polar(Angle.DToR(CType(_CMAngle.Text, Double), False), CType(_CMDist.Text, Double))
                     _ChangeByCode = True
                     _CMXY.Text = pt.X.ToString("N3") & ", " & pt.Y.ToString("N3")
@@ -398,6 +398,7 @@ Namespace Tools
                 Case Wall.PointModes.Left
                     Return aPoint.PointType.WallLeftToPoint
                 Case Wall.PointModes.Right
+                    ' The right line runs reversed, so its From point is the wall's To end (aPoint.Polarity).
                     Return aPoint.PointType.WallRightFromPoint
                 Case Wall.PointModes.Middle
                     Return aPoint.PointType.WallMiddleToPoint
