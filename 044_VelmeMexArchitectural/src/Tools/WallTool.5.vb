@@ -56,7 +56,7 @@ Partial Public Class WallTool
         If _ChangeByCode Then Exit Sub
 
         If _Points.Count = 1 Then
-            If IsNumeric(sText) Then
+            If IsNumeric(sText) AndAlso IsNumeric(_CMAngle.Text) Then
                 Dim angl As Double = Angle.DToR(CDbl(_CMAngle.Text), False)
                 Dim gp As gPoint = _Points(0).TogPoint.Polar(angl, CDbl(sText))
                 _ChangeByCode = True
@@ -181,6 +181,7 @@ Partial Public Class WallTool
         ' The dimension is offset 15 screen pixels at any zoom, e.g. 0.3 drawing units at a pixel
         ' size of 0.02.
         Dim dist As Distance = New Distance(downPoint, currentPoint, vd.BaseControl.ActiveDocument.ActiveLayOut.PixelSize * 15, wall.Building.LengthUnitDescription)
+        figures.AddRange(dist.GetSketch(vd.BaseControl.ActiveDocument))
 
         Dim ExtFrom As Point = Nothing
         Dim ExtTo As Point = Nothing
@@ -386,6 +387,8 @@ Partial Public Class WallTool
             CurrentPointFrom.Displace(Ln)
             CurrentPointTo.Displace(Ln)
         End If
+        UndoList.Add(New UndoableChange(Wall, "FromPoint", CurrentPointFrom, Wall.FromPoint))
+        UndoList.Add(New UndoableChange(Wall, "ToPoint", CurrentPointTo, Wall.ToPoint))
         Return UndoList
 
     End Function
