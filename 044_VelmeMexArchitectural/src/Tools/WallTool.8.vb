@@ -143,9 +143,8 @@ Partial Public Class WallTool
                                 lFinalChanges.Add(change, ChangedValues)
                         End Select
                     Case "elevation"
-                        ' This reads the wall from the first change, not from the current one. The
-                        ' command must be an ArchElementCommand, or the cast throws.
-                        Dim lmainWall = DirectCast(c.Changes(0).DataObject, Wall)
+                        ' The command must be an ArchElementCommand, or the cast throws.
+                        Dim lmainWall = lWall
                         DirectCast(c, ArchElementCommand).ExtraElementsToResketch.AddRange(lmainWall.GetOpenings)
                 End Select
             End If
