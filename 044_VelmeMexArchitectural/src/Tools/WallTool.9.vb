@@ -143,16 +143,17 @@ Namespace Tools
         End Sub
 
         Public Function PropertyGridButtonClicked(propertyPath As String, wall As Wall) As List(Of UndoableChange)
-            Dim f As New frmEditWallGroundSettings(wall)
-            ' Only Cancel discards the dialog. Any other result applies both ground elevations as
-            ' separate changes.
-            If f.ShowDialog = DialogResult.Cancel Then
-                Return New List(Of UndoableChange)
-            Else
-                Return {New UndoableChange(wall, "GroundElevationLeft", f.nmGroundLeft.Value),
-                        New UndoableChange(wall, "GroundElevationRight", f.nmGroundRight.Value)
-                        }.ToList()
-            End If
+            Using f As New frmEditWallGroundSettings(wall)
+                ' Only Cancel discards the dialog. Any other result applies both ground elevations as
+                ' separate changes.
+                If f.ShowDialog = DialogResult.Cancel Then
+                    Return New List(Of UndoableChange)
+                Else
+                    Return {New UndoableChange(wall, "GroundElevationLeft", f.nmGroundLeft.Value),
+                            New UndoableChange(wall, "GroundElevationRight", f.nmGroundRight.Value)
+                            }.ToList()
+                End If
+            End Using
         End Function
 
     End Class
