@@ -123,8 +123,8 @@ Public Class WallUpdater
         extraBase.RemoveSameVertexes(0.001)
         extraBase.RemoveSameLinePoints(0.001)
 
-        Dim newHeight = GetNewWallHeight(wall, roofFaceAbove)
-        ' The base sits on the wall top as lowered for this face alone.
+        Dim newHeight = GetRoofFacesAbove(wall).Select(Function(f) GetNewWallHeight(wall, f)).DefaultIfEmpty(wall.Height).Min
+        ' The base sits on the wall top as lowered for all faces above.
         extraBase.Z = wall.Elevation + newHeight
         Dim extraExterior = WallExtraPart.GetExteriorPolyline(extraBase, extraTop, wall)
         Dim extraInterior = WallExtraPart.GetInteriorPolyline(extraBase, extraTop, wall)
