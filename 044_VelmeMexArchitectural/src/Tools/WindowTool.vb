@@ -542,11 +542,11 @@ Namespace Tools
                 newFrom = New Point(Window.Wall.LeftLine.FromPoint)
                 newTo = newFrom.Polar(Window.Wall.LeftLine.Angle, Window.Width)
             End If
-            ' When the far end leaves the line, it is anchored at the wall's ToPoint and Width is
+            ' When the far end leaves the line, it is anchored at the left line's ToPoint and Width is
             ' measured back along the left line's angle. This check runs after the one above, so
             ' it can override it.
             If Not Window.Wall.LeftLine.PointOnLine(newTo, 0.000001) Then
-                newTo = New Point(Window.Wall.ToPoint)
+                newTo = New Point(Window.Wall.LeftLine.ToPoint)
                 newFrom = newTo.Polar(Window.Wall.LeftLine.Angle, -Window.Width)
             End If
             If AddHelperDistances Then
@@ -676,7 +676,7 @@ Namespace Tools
                 newTo = newFrom.Polar(Window.Wall.LeftLine.Angle, Window.Width)
             End If
             If Not Window.Wall.LeftLine.PointOnLine(newTo, 0.000001) Then
-                newTo = New Point(Window.Wall.ToPoint)
+                newTo = New Point(Window.Wall.LeftLine.ToPoint)
                 newFrom = newTo.Polar(Window.Wall.LeftLine.Angle, -Window.Width)
             End If
 
@@ -808,7 +808,7 @@ Namespace Tools
         End Function
 
         ''' <summary>
-        ''' Rebuilds the gallery items from the current types, listing only the Window subtype. It
+        ''' Rebuilds the gallery items from the current types, skipping only Door types. It
         ''' runs after any type is added, modified or removed.
         ''' </summary>
         Private Sub ReloadOpeningTypesGallery()
@@ -816,7 +816,7 @@ Namespace Tools
             pg = _Toolset.GetTool("WindowOpeningTypes")
             pg.Items.Clear()
             For Each OType As OpeningType In _Building.OpeningTypes
-                If OType.Type = OpeningType.SubType.Window Then
+                If Not OType.Type = OpeningType.SubType.Door Then
                     Dim PreviewText() As String = {OType.Code, OType.Name, "U: " & OType.U.ToString("N3")}
                     If _ToolProperties.SimpleConstructionAndOpeningTypes Then
                         PreviewText = {OType.Code, OType.Name, OType.InitialWidth.ToString("N2") & " x " & OType.InitialHeight.ToString("N2") & " " & Units.GetUnitDescription(_units.Unit_Length, False)}
@@ -831,7 +831,7 @@ Namespace Tools
 
         Public ReadOnly Property Gallery As WindowsForms.Toolsets.PopupGallery Implements IToolWithOpeningTypesGallery.Gallery
             Get
-                Return _Toolset.GetTool("OpeningTypes")
+                Return _Toolset.GetTool("WindowOpeningTypes")
             End Get
         End Property
 
