@@ -181,6 +181,7 @@ Public Class Animator
         ' Every frame rebuilds the whole drawing. Each Sketch call also replays all keyframes
         ' again.
         Document.Entities.RemoveAll()
+        _Sketches.Clear()
         For Each l In _Building.Elements
             Sketch(l, FrameNr)
         Next
