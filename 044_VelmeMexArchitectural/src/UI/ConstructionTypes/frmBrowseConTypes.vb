@@ -103,7 +103,7 @@ Public Class frmBrowseConTypes
         vd2d.SetCustomMousePointer(New Cursor(VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap().GetHicon()))
 
         Document3D.ToolTipDispProps.ToolTipAligment = StringAlignment.Near
-        Dim toolTipColor As Color = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.B, Color.AliceBlue.G)
+        Dim toolTipColor As Color = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.G, Color.AliceBlue.B)
         Document3D.ToolTipDispProps.BkColor = toolTipColor
         Document3D.ToolTipDispProps.FrameColor = Color.Blue
 
@@ -170,9 +170,9 @@ Public Class frmBrowseConTypes
 
 
             listCTypes.Items.Add(item)
-            listCTypes.EndUpdate()
 
         Next
+        listCTypes.EndUpdate()
 
 
     End Sub
