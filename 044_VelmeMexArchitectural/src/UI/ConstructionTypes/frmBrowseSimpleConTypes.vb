@@ -164,7 +164,7 @@ Public Class frmBrowseSimpleConTypes
             If itm.Tag Is t Then
                 Dim img As Image = VelmeMex.Libraries.HatchPattern.Thumbnail(t.HatchPattern, t.HatchScale,
                                                                            t.FillColor, t.FillBkColor, t.Thickness, t.Thickness,
-                                                                           True, , 64, 64)
+                                                                           True, t.PenColor, 64, 64)
                 ' Reusing the guid key lets the item pick up the new image without changing its
                 ' ImageKey.
                 If imgList.Images.ContainsKey(t.guid.ToString) Then imgList.Images.RemoveByKey(t.guid.ToString)
@@ -214,7 +214,7 @@ Public Class frmBrowseSimpleConTypes
                           CurrentConstructionType.Code, _CTypesUsages(_CopyToOriginalMap(CurrentConstructionType)).Count.ToString()),
                        MsgBoxStyle.Exclamation)
             Else
-                If MsgBox(Me("Message_ConfirmDelete", CurrentConstructionType.Code), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question) =
+                If MsgBox(Me("Message_ConfirmDelete", CurrentConstructionType.Code), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) =
                    MsgBoxResult.Yes Then
 
                     Dim cmd As New Command(UndoableChange.RemoveFromList(CurrentConstructionType, _ctypesCopy), "")
@@ -259,7 +259,7 @@ Public Class frmBrowseSimpleConTypes
     ''' </summary>
     Public ReadOnly Property SelectedConstructionType() As Elements.ConstructionType
         Get
-            If _CopyToOriginalMap.ContainsKey(CurrentConstructionType) Then
+            If CurrentConstructionType IsNot Nothing AndAlso _CopyToOriginalMap.ContainsKey(CurrentConstructionType) Then
                 Return _CopyToOriginalMap(CurrentConstructionType)
             Else
                 Return CurrentConstructionType
@@ -368,23 +368,24 @@ Public Class frmBrowseSimpleConTypes
     End Sub
 
     Private Sub _xCTypePropGrid_PropertyButtonClicked(sender As XPropertyGrid, ByVal Propdata As PropertiesGrid.PropData) Handles _xCTypePropGrid.PropertyButtonClicked
-        Dim fPatterns As New frmSelectLibHatch(False, False)
-        If fPatterns.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim allChanges As New List(Of UndoableChange)
-            ' Pattern and scale are changed together so the chosen hatch keeps its default scale.
-            allChanges.Add(New UndoableChange(Me._cType, "HatchPattern", fPatterns.SelectedHatch.Name, Me._cType.HatchPattern))
-            allChanges.Add(New UndoableChange(Me._cType, "HatchScale", fPatterns.SelectedHatch.DefaultScale, Me._cType.HatchScale))
+        Using fPatterns As New frmSelectLibHatch(False, False)
+            If fPatterns.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Dim allChanges As New List(Of UndoableChange)
+                ' Pattern and scale are changed together so the chosen hatch keeps its default scale.
+                allChanges.Add(New UndoableChange(Me._cType, "HatchPattern", fPatterns.SelectedHatch.Name, Me._cType.HatchPattern))
+                allChanges.Add(New UndoableChange(Me._cType, "HatchScale", fPatterns.SelectedHatch.DefaultScale, Me._cType.HatchScale))
 
-            Dim cmd As New Command(allChanges, Me("%%ChangedFillStyle%%", _cType.Code))
-            cmd.Execute()
+                Dim cmd As New Command(allChanges, Me("%%ChangedFillStyle%%", _cType.Code))
+                cmd.Execute()
 
-            ' Pushes the new values into the grid so it shows what was just set on the type.
-            _xCTypePropGrid.SetPropertyValue("HatchPattern", fPatterns.SelectedHatch.Name)
-            _xCTypePropGrid.SetPropertyValue("HatchScale", fPatterns.SelectedHatch.DefaultScale)
+                ' Pushes the new values into the grid so it shows what was just set on the type.
+                _xCTypePropGrid.SetPropertyValue("HatchPattern", fPatterns.SelectedHatch.Name)
+                _xCTypePropGrid.SetPropertyValue("HatchScale", fPatterns.SelectedHatch.DefaultScale)
 
-            UpdateListItem(_cType)
+                UpdateListItem(_cType)
 
-        End If
+            End If
+        End Using
     End Sub
 #End Region
 
