@@ -224,7 +224,11 @@ Public Class frmBrowseSimpleOpenTypes
             cmd.Execute(False)
             _undoControler.Add(cmd)
             LoadList()
-            OpeningType = _otypes(0)
+            If listOTypes.Items.Count > 0 Then
+                OpeningType = CType(listOTypes.Items(0).Tag, OpeningType)
+            Else
+                OpeningType = _otypes(0)
+            End If
         End If
     End Sub
 
@@ -241,8 +245,12 @@ Public Class frmBrowseSimpleOpenTypes
 
     Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         DialogResult = Windows.Forms.DialogResult.Cancel
-        ' Every add, remove and property edit from this session is reverted.
-        _undoControler.UndoAll()
+    End Sub
+
+    Private Sub frmBrowseSimpleOpenTypes_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Unless the dialog ends with OK, every add, remove and property edit from this session
+        ' is reverted.
+        If DialogResult <> Windows.Forms.DialogResult.OK Then _undoControler.UndoAll()
     End Sub
 
 
