@@ -198,12 +198,12 @@ Public Class frmSelectLibConstructionTypes
 
             Dim nFT As TreeNode = Treeview.GetTreeNodeByTag(tcType, MyTree.Nodes)
 
-            If nFT Is Nothing Then nFT = MyTree.Nodes("ROOT")
+            If nFT Is Nothing Then nFT = MyTree.Nodes(0)
             MyTree.SelectedNode = nFT
             DBGridConstructionTypes.ActiveRow = GetUltraGridRow(DBGridConstructionTypes, "guid", tcType.guid.ToString)
         Else
 
-            MyTree.SelectedNode = MyTree.Nodes("ROOT")
+            MyTree.SelectedNode = MyTree.Nodes(0)
         End If
     End Sub
 
@@ -259,6 +259,7 @@ Public Class frmSelectLibConstructionTypes
             With imgs
 
                 .Images.Add("Folder", Imaging.Utils.GetImage("Common\folder_16.png"))
+                .Images.Add("FolderLocked", Imaging.Utils.GetImage("Common\folder_16_locked.png"))
                 .Images.Add("ConstructionTypeSimple", Imaging.Utils.GetImage("ConstructionTypes\construction_type_16c.png"))
             End With
 
