@@ -10,6 +10,9 @@ Public Class frmShowConTypeSketch
     Private _units As Units
     Private _ActiveConstructionType As ConstructionType
 
+    Private _cursor3D As Cursor
+    Private _cursor2D As Cursor
+
     Public Sub New(conType As ConstructionType, units As Units)
 
         ' This call is required by the Windows Form Designer.
@@ -51,13 +54,19 @@ Public Class frmShowConTypeSketch
         Me.tabControlDrawings.SelectedTab = Me.tab3D.Tab
 
 
-        Me.vd3d.SetCustomMousePointer(New Cursor(VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon))
-        Me.vd2d.SetCustomMousePointer(New Cursor(VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon))
+        ReleaseCursors()
+        ' Each cursor owns the icon handle it is made from and destroys it when disposed.
+        Using arrowBitmap = VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap
+            _cursor3D = New Cursor(arrowBitmap.GetHicon)
+            _cursor2D = New Cursor(arrowBitmap.GetHicon)
+        End Using
+        Me.vd3d.SetCustomMousePointer(_cursor3D)
+        Me.vd2d.SetCustomMousePointer(_cursor2D)
 
         ' tool tips
         Document3D.ToolTipDispProps.ToolTipAligment = StringAlignment.Near
         ' Alpha 180 of 255 makes the tooltip background partly transparent.
-        Dim backColor = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.B, Color.AliceBlue.G)
+        Dim backColor = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.G, Color.AliceBlue.B)
         Document3D.ToolTipDispProps.BkColor = backColor
         Document3D.ToolTipDispProps.FrameColor = Color.Blue
 
@@ -121,6 +130,17 @@ Public Class frmShowConTypeSketch
             Return Me.vd2d.ActiveDocument
         End Get
     End Property
+
+    Private Sub frmShowSketch_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        ReleaseCursors()
+    End Sub
+
+    Private Sub ReleaseCursors()
+        _cursor3D?.Dispose()
+        _cursor3D = Nothing
+        _cursor2D?.Dispose()
+        _cursor2D = Nothing
+    End Sub
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
