@@ -132,7 +132,7 @@ Public Class pnlEditConType
         ' SET Visualisation PROPERTIES
         ' Set Document3D defaults
         Document3D.ToolTipDispProps.ToolTipAligment = StringAlignment.Near
-        Dim toolTipColor As Color = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.B, Color.AliceBlue.G) 'DIAFANO MPLE
+        Dim toolTipColor As Color = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.G, Color.AliceBlue.B) 'DIAFANO MPLE
         Document3D.ToolTipDispProps.BkColor = toolTipColor
         Document3D.ToolTipDispProps.FrameColor = Color.Blue
         Document3D.EnableAutoGripOn = False
@@ -423,6 +423,9 @@ Public Class pnlEditConType
                 changes.Add(UndoableChange.RemoveFromList(layer, _ActiveConstructionType.Details, Nothing, "", -1))
             End If
         End While
+        If changes.Count = 0 Then
+            changes.Add(UndoableChange.RemoveFromList(ActiveLayer, _ActiveConstructionType.Details, Nothing, "", -1))
+        End If
 
         Dim cmd As Command = New Command(changes, "Delete Layer", AddressOf UpdateControls, Nothing)
         cmd.RemoveDuplicateChanges()
@@ -1141,7 +1144,7 @@ Public Class pnlEditConType
         picSkarifimata.Image = VelmeMex.Libraries.HatchPattern.Thumbnail(_ActiveConstructionType.FacadeHatchPattern, _ActiveConstructionType.FacadeHatchScale * 0.5, _ActiveConstructionType.FacadeFillColor, _ActiveConstructionType.FacadeFillBkColor, 0.5, 0.5, True, Color.Empty, 100, 100, Nothing)
 
     End Sub
-    Private Sub ContextMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuDetailsAdd.Click, cmnuDetailsEdit.Click, cmnuDetailsDelete.Click, cmnuDetailsCut.Click, cmnuDetailsCopy.Click
+    Private Sub ContextMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuDetailsAdd.Click, cmnuDetailsEdit.Click, cmnuDetailsDelete.Click, cmnuDetailsCut.Click, cmnuDetailsCopy.Click, cmnuDetailsPaste.Click, cmnuDetailsInvert.Click, cmnuDetailsReload.Click
         Action(CType(sender, ToolStripMenuItem).Name, Nothing)
     End Sub
 
