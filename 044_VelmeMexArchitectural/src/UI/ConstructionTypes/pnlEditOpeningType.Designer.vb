@@ -9,7 +9,9 @@ Partial Class pnlEditOpeningType
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
-            _xpGrid.Control.Dispose()
+            If disposing AndAlso _xpGrid IsNot Nothing Then
+                _xpGrid.Control.Dispose()
+            End If
 
         Finally
             MyBase.Dispose(disposing)
