@@ -266,6 +266,7 @@ Partial Public Class pnlEditOpeningType
       Set(ByVal Value As Boolean)
          ' Refreshing visibility also re-applies the lock to the grid.
          _locked = Value
+         If Not _locked Then InitializePropertyGrid()
          UpdatePropertyGrid_PropertiesVisibility()
       End Set
    End Property
@@ -582,23 +583,24 @@ Partial Public Class pnlEditOpeningType
          _xpGrid.Update()
          Return
       End If
-      Dim frmSelectTOTEEUvalue As New VelmeMex.TOTEE.UI.frmSelectUValueFromTOTEE_Table3_12(_ActiveOpeningType.Type, Application.Current.Language)
-      If frmSelectTOTEEUvalue.ShowDialog = Windows.Forms.DialogResult.OK Then
-         _xpGrid.EndEdit()
-         With frmSelectTOTEEUvalue.SelectedValue
-            Dim UndoableChanges As New List(Of UndoableChange)
-            ' U, F_f_h, F_f_c and Name go into one command, so a single undo restores all four.
-            ' F_f_h and F_f_c both take nFf.
-            UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "U", .nUValue, _ActiveOpeningType.U, Nothing, ""))
-            UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "F_f_h", .nFf, _ActiveOpeningType.F_f_h, Nothing, ""))
-            UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "F_f_c", .nFf, _ActiveOpeningType.F_f_c, Nothing, ""))
-            UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "Name", .sDescription, _ActiveOpeningType.Name, Nothing, ""))
-            Dim c = New Command(UndoableChanges, "Επιλογή τιμών από TOTEE", Nothing, Nothing)
-            c.Execute(False)
-            RaiseEvent DataChanged(c, Me)
-            _xpGrid.Update()
-         End With
-      End If
+      Using frmSelectTOTEEUvalue As New VelmeMex.TOTEE.UI.frmSelectUValueFromTOTEE_Table3_12(_ActiveOpeningType.Type, Application.Current.Language)
+         If frmSelectTOTEEUvalue.ShowDialog = Windows.Forms.DialogResult.OK Then
+            _xpGrid.EndEdit()
+            With frmSelectTOTEEUvalue.SelectedValue
+               Dim UndoableChanges As New List(Of UndoableChange)
+               ' U, F_f_h, F_f_c and Name go into one command, so a single undo restores all four.
+               ' F_f_h and F_f_c both take nFf.
+               UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "U", .nUValue, _ActiveOpeningType.U, Nothing, ""))
+               UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "F_f_h", .nFf, _ActiveOpeningType.F_f_h, Nothing, ""))
+               UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "F_f_c", .nFf, _ActiveOpeningType.F_f_c, Nothing, ""))
+               UndoableChanges.Add(New UndoableChange(_ActiveOpeningType, "Name", .sDescription, _ActiveOpeningType.Name, Nothing, ""))
+               Dim c = New Command(UndoableChanges, "Επιλογή τιμών από TOTEE", Nothing, Nothing)
+               c.Execute(False)
+               RaiseEvent DataChanged(c, Me)
+               _xpGrid.Update()
+            End With
+         End If
+      End Using
    End Sub
    Private Sub UgValueButtonClicked()
       If Me.frmSParam.ShowDialog(VelmeMex.TOTEE.UI.frmSelectTOTEEParameter.WhatToSelect.Ug) = Windows.Forms.DialogResult.OK Then
@@ -639,16 +641,17 @@ Partial Public Class pnlEditOpeningType
       End If
    End Sub
    Private Sub AlphaButtonClicked()
-      Dim f As New VelmeMex.TOTEE.frmSelectAlpha
-      If f.ShowDialog = Windows.Forms.DialogResult.OK Then
-         Dim NewVisChanges As New UndoableChange(_ActiveOpeningType, "Alpha", f.SelectedValue, Nothing, "")
+      Using f As New VelmeMex.TOTEE.frmSelectAlpha
+         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim NewVisChanges As New UndoableChange(_ActiveOpeningType, "Alpha", f.SelectedValue, Nothing, "")
 
-         _xpGrid.EndEdit()
-         Dim c = New Command(NewVisChanges, "Επιλογή τιμών από TOTEE", Nothing, Nothing)
-         c.Execute(False)
-         RaiseEvent DataChanged(c, Me)
-         _xpGrid.Update()
-      End If
+            _xpGrid.EndEdit()
+            Dim c = New Command(NewVisChanges, "Επιλογή τιμών από TOTEE", Nothing, Nothing)
+            c.Execute(False)
+            RaiseEvent DataChanged(c, Me)
+            _xpGrid.Update()
+         End If
+      End Using
    End Sub
    Private Sub GwButtonClicked()
       ' If the application action returns Nothing, gw is left unchanged; there is no dialog
@@ -664,26 +667,28 @@ Partial Public Class pnlEditOpeningType
    End Sub
 
    Private Sub RollBoxUButtonClicked()
-      Dim f As New frmSelectUrb
-      If f.ShowDialog = Windows.Forms.DialogResult.OK Then
-         Dim cmd As New Command(New UndoableChange(ActiveOpeningType, "RollBoxU", f.SelectedValue, Nothing, ""), "", Nothing, Nothing)
+      Using f As New frmSelectUrb
+         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim cmd As New Command(New UndoableChange(ActiveOpeningType, "RollBoxU", f.SelectedValue, Nothing, ""), "", Nothing, Nothing)
 
-         _xpGrid.EndEdit()
-
-         RaiseEvent DataChanged(cmd, Me)
-         _xpGrid.Update()
-      End If
+            _xpGrid.EndEdit()
+            cmd.Execute(False)
+            RaiseEvent DataChanged(cmd, Me)
+            _xpGrid.Update()
+         End If
+      End Using
    End Sub
    Private Sub SheetThermalResistanceButtonClicked()
-      Dim f As New frmSelectRrb
-      If f.ShowDialog = Windows.Forms.DialogResult.OK Then
-         Dim cmd As New Command(New UndoableChange(ActiveOpeningType, "SheetThermalResistance", f.SelectedValue, Nothing, ""), "", Nothing, Nothing)
+      Using f As New frmSelectRrb
+         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim cmd As New Command(New UndoableChange(ActiveOpeningType, "SheetThermalResistance", f.SelectedValue, Nothing, ""), "", Nothing, Nothing)
 
-         _xpGrid.EndEdit()
-
-         RaiseEvent DataChanged(cmd, Me)
-         _xpGrid.Update()
-      End If
+            _xpGrid.EndEdit()
+            cmd.Execute(False)
+            RaiseEvent DataChanged(cmd, Me)
+            _xpGrid.Update()
+         End If
+      End Using
    End Sub
 
    Private Sub psiButtonClicked()
