@@ -10,7 +10,7 @@ Partial Class pnlLibConstructionTypes
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
-            MyTree.Dispose()
+            If disposing AndAlso MyTree IsNot Nothing Then MyTree.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try
