@@ -292,10 +292,14 @@ Public Class pnlLibConstructionTypes
             LibVelmeMex.Units = _Units
         End If
 
-        ' LibUser is built anew on every reload, while LibVelmeMex is built once and only receives
-        ' the current units. Favorites are resolved against the VelmeMex library so that entries
-        ' pointing there get their Reference.
-        LibUser = New Libraries.ConstructionTypes(LibraryType.User, _Units)
+        ' Both libraries are built once and afterwards only receive the current units. Favorites
+        ' are resolved against the VelmeMex library so that entries pointing there get their
+        ' Reference.
+        If LibUser Is Nothing Then
+            LibUser = New Libraries.ConstructionTypes(LibraryType.User, _Units)
+        Else
+            LibUser.Units = _Units
+        End If
         LibUser.ResolveFavorites(LibVelmeMex)
         _XGridFavorites.Datasource = LibUser.Favorites
         _XGridFavorites.CurrentUnits = _Units.GetUnitDescriptions(True)
@@ -362,7 +366,9 @@ Public Class pnlLibConstructionTypes
 
             MyTree.LabelEdit = False
             MyTree.Nodes.Clear()
+            Dim oldLst As ImageList = MyTree.ImageList
             MyTree.ImageList = imgLst
+            If oldLst IsNot Nothing AndAlso oldLst IsNot imgLst Then oldLst.Dispose()
             Dim n As TreeNode = Nothing
 
             For Each cat As Category In LibVelmeMex.Categories
@@ -458,7 +464,7 @@ Public Class pnlLibConstructionTypes
 
         layout.Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
         layout.Override.RowSelectorNumberStyle = RowSelectorNumberStyle.VisibleIndex
-        layout.Override.SelectTypeRow = SelectType.None
+        layout.Override.SelectTypeRow = SelectType.Extended
 
         Dim band As UltraGridBand = layout.Bands(0)
         band.ColHeaderLines = 4
@@ -597,9 +603,9 @@ Public Class pnlLibConstructionTypes
             Case "paste", cmnuPaste.Name.ToLowerInvariant
                 ClipboardPaste()
 
-            Case "IMPORTLIBRARIES"
+            Case "importlibraries"
 
-            Case "CONVERTLIBRARIES"
+            Case "convertlibraries"
 
             Case "exportlibraries"
                 Dim pth As String = Applications.WindowsForms.Dialogs.SaveFileAs(_Controls.GetString("%%ExportLibrary%%"), "", "construction_materials.lib", "Lib Files (*.lib)|*.lib")
@@ -993,7 +999,7 @@ Public Class pnlLibConstructionTypes
     Private Sub _pnlCType_DataChanged(ByVal cmd As VelmeMex.Undo.Command, ByVal sender As Object) Handles _pnlEditConType.DataChanged
 
         Dim t As TreeNode = Treeview.GetTreeNodeByTag(_ActiveConstructionType, MyTree.Nodes)
-        If t IsNot Nothing Then t.Text = _ActiveConstructionType.Name
+        If t IsNot Nothing Then t.Text = _ActiveConstructionType.CodeU
 
         RaiseEvent DataChanged(cmd, Me)
 
@@ -1061,7 +1067,7 @@ Public Class pnlLibConstructionTypes
 
     Private Sub MyTree_AfterLabelEdit(sender As Object, e As NodeLabelEditEventArgs) Handles MyTree.AfterLabelEdit
         ' Label is Nothing when the edit ends with no change, and a blank name cancels the edit.
-        ' Only category renames become an undoable command here.
+        ' Category and construction type renames become undoable commands here.
         If e.Label IsNot Nothing Then
             Dim s As String = e.Label.Trim
             If s = "" Then
@@ -1072,6 +1078,12 @@ Public Class pnlLibConstructionTypes
                         Dim cmd As New Command(New UndoableChange(e.Node.Tag, "Name", s, CType(e.Node.Tag, Category).Name, Nothing, ""), "", Nothing, Nothing)
                         cmd.Execute(False)
                         RaiseEvent DataChanged(cmd, Me)
+                    Case TypeOf e.Node.Tag Is ConstructionType
+                        Dim cmd As New Command(New UndoableChange(e.Node.Tag, "Code", s, CType(e.Node.Tag, ConstructionType).Code, Nothing, ""), "", Nothing, Nothing)
+                        cmd.Execute(False)
+                        RaiseEvent DataChanged(cmd, Me)
+                        e.CancelEdit = True
+                        e.Node.Text = CType(e.Node.Tag, ConstructionType).CodeU
                 End Select
             End If
         End If
@@ -1170,7 +1182,7 @@ Public Class pnlLibConstructionTypes
 
     ''' <summary>
     ''' The edit panel's DataChanged is also handled by _pnlCType_DataChanged, which sets the active
-    ''' type's node text to its Name. This handler sets the selected node's text to CodeU.
+    ''' type's node text to its CodeU. This handler sets the selected node's text to CodeU.
     ''' </summary>
     Private Sub _Controls_ControlChangedData() Handles _Controls.ControlChangedData, _XGridConstructionTypes.ChangedData, _pnlEditConType.DataChanged
         If MyTree.SelectedNode Is Nothing Then Return
@@ -1215,6 +1227,8 @@ Public Class pnlLibConstructionTypes
             ' DragOver accepts the drag only when the data holds a TreeNode; the clone serves that
             ' check.
             MyTree.DoDragDrop(_MouseDownNode.Clone, DragDropEffects.Move)
+            _MouseDownNode = Nothing
+            _MouseDownPoint = Nothing
         End If
 
     End Sub
@@ -1226,8 +1240,8 @@ Public Class pnlLibConstructionTypes
 
     Private Sub treeTwo_DragOver(sender As Object, e As DragEventArgs)
         Dim tv As System.Windows.Forms.TreeView = CType(sender, System.Windows.Forms.TreeView)
-        ' Drops are accepted only on Category nodes. Over types or empty space the effect stays
-        ' None and DragDrop is not raised.
+        ' Drops are accepted only on unlocked Category nodes of the dragged type's library. Over
+        ' types, other libraries or empty space the effect stays None and DragDrop is not raised.
         e.Effect = DragDropEffects.None
         If e.Data.GetData(GetType(TreeNode)) IsNot Nothing Then
 
@@ -1238,7 +1252,7 @@ Public Class pnlLibConstructionTypes
             Dim n As TreeNode = tv.GetNodeAt(p)
             If n Is Nothing OrElse n.Tag Is Nothing Then Return
 
-            If TypeOf n.Tag Is Category Then
+            If TypeOf n.Tag Is Category AndAlso _MouseDownNode IsNot Nothing AndAlso Not NodeLocked(n) AndAlso GetNodeLibrary(n) Is GetNodeLibrary(_MouseDownNode) Then
                 ' Set the effect to move. 
                 e.Effect = DragDropEffects.Move
             End If
@@ -1258,8 +1272,11 @@ Public Class pnlLibConstructionTypes
         n.Nodes.Add(_MouseDownNode)
         n.Expand()
 
-        ' The type's Category is changed directly to match its new parent node.
-        CType(_MouseDownNode.Tag, ConstructionType).Category = CType(n.Tag, Category)
+        ' The type's Category is changed through an undoable command to match its new parent node.
+        Dim dragged As ConstructionType = CType(_MouseDownNode.Tag, ConstructionType)
+        Dim cmd As New Command(New UndoableChange(dragged, "Category", CType(n.Tag, Category), dragged.Category, Nothing, ""), "", AddressOf LoadMyTree, Treeview.GetRootNode(n))
+        cmd.Execute(False)
+        RaiseEvent DataChanged(cmd, Me)
         _MouseDownNode = Nothing
         _MouseDownPoint = Nothing
 
