@@ -86,7 +86,7 @@ Partial Public NotInheritable Class Editor2D
 
             ' The elevation check looks at every change, but only the first change's floor has its
             ' elements passed as the third list to Update3DSketch.
-            If c.Changes(0).PropertyName IsNot Nothing AndAlso c.Changes.Any(Function(change) change.PropertyName.ToLowerInvariant() = "elevation") Then
+            If c.Changes(0).PropertyName IsNot Nothing AndAlso c.Changes.Any(Function(change) change.PropertyName IsNot Nothing AndAlso change.PropertyName.ToLowerInvariant() = "elevation") Then
 
                 Dim affectedElements As New List(Of Element)
 
@@ -225,7 +225,7 @@ Partial Public NotInheritable Class Editor2D
                     ' The script starts with the view size. InvariantCulture makes the text
                     ' independent of the user's locale. Because this entry exists, the list is
                     ' never empty while recording, so Last below cannot fail.
-                    _recordedActions.Add($"p.Editor2dSetViewSize({_vd.BaseControl.ActiveDocument.ActiveLayOut.ViewSize.ToString("N2", Globalization.CultureInfo.InvariantCulture)})")
+                    _recordedActions.Add($"p.Editor2dSetViewSize({_vd.BaseControl.ActiveDocument.ActiveLayOut.ViewSize.ToString("F2", Globalization.CultureInfo.InvariantCulture)})")
                 End If
             Else
                 ' Unchecking shows the whole script once and then ends recording.
@@ -266,6 +266,7 @@ Partial Public NotInheritable Class Editor2D
         tb.ScrollBars = ScrollBars.Both
         tb.Text = text
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     Friend Sub ClearTools()
@@ -282,6 +283,8 @@ Partial Public NotInheritable Class Editor2D
     End Sub
 
     Private Shared Property _ContextMenuVisible As Boolean
+    Private Shared ReadOnly _ContextMenuLock As New Object
+    Private Shared _ContextMenuOpenCount As Integer
 
     Public Shared Sub AddToolContextMenuHandlers(contextMenu As ContextMenuStrip)
         AddHandler contextMenu.Opened, AddressOf ContextMenuOpened
@@ -289,23 +292,35 @@ Partial Public NotInheritable Class Editor2D
     End Sub
 
     Public Shared Sub ContextMenuOpened()
-        _ContextMenuVisible = True
+        SyncLock _ContextMenuLock
+            _ContextMenuOpenCount += 1
+            _ContextMenuVisible = True
+        End SyncLock
     End Sub
 
     Public Shared Sub ContextMenuClosed()
-        ' The flag is cleared 100 ms after closing, on another thread. A check made right after
+        ' The flag is cleared 100 ms after closing, on another thread, unless the menu has been
+        ' opened again meanwhile. A check made right after
         ' the menu closes, for example while handling the same click, still sees it as visible.
+        Dim openCount As Integer
+        SyncLock _ContextMenuLock
+            openCount = _ContextMenuOpenCount
+        End SyncLock
         Dim backgroundThread As New System.Threading.Thread(
             Sub()
                 Threading.Thread.Sleep(100)
-                _ContextMenuVisible = False
+                SyncLock _ContextMenuLock
+                    If _ContextMenuOpenCount = openCount Then _ContextMenuVisible = False
+                End SyncLock
             End Sub)
         backgroundThread.Start()
     End Sub
 
     Public Shared ReadOnly Property ContextMenuVisible As Boolean
         Get
-            Return _ContextMenuVisible
+            SyncLock _ContextMenuLock
+                Return _ContextMenuVisible
+            End SyncLock
         End Get
     End Property
 
