@@ -387,7 +387,7 @@ Partial Public NotInheritable Class Editor2D
         ActiveFloorSketch.RedrawErrors()
         ' The invariant culture keeps the decimal point a dot whatever the user's locale, e.g. a
         ' view size of 3.14159 is recorded as "3.14".
-        ActionRecording(String.Format("p.Editor2dSetViewSize({0})", _vd.BaseControl.ActiveDocument.ActiveLayOut.ViewSize.ToString("N2", Globalization.CultureInfo.InvariantCulture)), Nothing)
+        ActionRecording(String.Format("p.Editor2dSetViewSize({0})", _vd.BaseControl.ActiveDocument.ActiveLayOut.ViewSize.ToString("F2", Globalization.CultureInfo.InvariantCulture)), Nothing)
     End Sub
 
 #End Region
