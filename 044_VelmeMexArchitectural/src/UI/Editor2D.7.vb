@@ -275,9 +275,8 @@ Partial Public NotInheritable Class Editor2D
         If Not TSystem.UnitTestsUtil.InUnitTests Then Return
         Dim errors = GetSketchErrors()
         If errors.Any Then
-            errors = GetSketchErrors()
             Dim msg = String.Join(Environment.NewLine, errors.Select(Function(e) e.Message))
-            Throw New Exception($"Found some ghost sketches")
+            Throw New Exception($"Found some ghost sketches:{Environment.NewLine}{msg}")
         End If
     End Sub
 
