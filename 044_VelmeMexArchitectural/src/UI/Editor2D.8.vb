@@ -248,6 +248,7 @@ Partial Public NotInheritable Class Editor2D
                 MessageBox.Show(_Strings.LocalizedString("FloorPlan_AddFileLocked"), _Strings.LocalizedString("FloorPlan"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return Nothing
             End Try
+            fp.AssociationType = FloorPlan.FloorPlanAssociationType.Embedded
         End If
         Return fp
     End Function
