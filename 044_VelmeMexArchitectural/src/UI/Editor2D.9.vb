@@ -235,74 +235,77 @@ Partial Public NotInheritable Class Editor2D
       waitForm.Show()
     End If
 
-    'Before importing the new model, remove all other floors.
-    For Each existingFloor As Floor In _Building.Floors.ToArray
-      Dim cmd As New DeleteFloorCommand(_Building, existingFloor, _Strings.LocalizedString("DeleteFloor"))
-      HandleToolCommand(cmd)
-    Next
+    Try
+      'Before importing the new model, remove all other floors.
+      For Each existingFloor As Floor In _Building.Floors.ToArray
+        Dim cmd As New DeleteFloorCommand(_Building, existingFloor, _Strings.LocalizedString("DeleteFloor"))
+        HandleToolCommand(cmd)
+      Next
 
-    Dim importer = New BuildingImporter(_Building, _ExtraTools.GetFlatManager())
-    importer.ImportFromFile(projectFile)
+      Dim importer = New BuildingImporter(_Building, _ExtraTools.GetFlatManager())
+      importer.ImportFromFile(projectFile)
 
-    ' Each imported floor is swapped for its application-specific counterpart, keeping the order
-    ' in which Floors enumerates them.
-    Dim FloorMapping = _Building.Floors.ToDictionary(Function(f) f, Function(f) _ExtraTools.GetAppSpecificFloor(f))
+      ' Each imported floor is swapped for its application-specific counterpart, keeping the order
+      ' in which Floors enumerates them.
+      Dim FloorMapping = _Building.Floors.ToDictionary(Function(f) f, Function(f) _ExtraTools.GetAppSpecificFloor(f))
 
-    _Building.Floors.Clear()
-    For Each f As Floor In FloorMapping.Values
-      _Building.Floors.Add(f)
-    Next
+      _Building.Floors.Clear()
+      For Each f As Floor In FloorMapping.Values
+        _Building.Floors.Add(f)
+      Next
 
-    _Building.Elements.ToList().ForEach(
-      Sub(e As Element)
-        _ExtraTools.FinishImportedElement(e)
-      End Sub)
+      _Building.Elements.ToList().ForEach(
+        Sub(e As Element)
+          _ExtraTools.FinishImportedElement(e)
+        End Sub)
 
-    'Finish room and flat definitions
-    Dim undoChanges = New List(Of UndoableChange)
-    _Building.Rooms.ToList.ForEach(
-      Sub(r As Room)
-        _ExtraTools.GetAugmentedObject(r, undoChanges)
-      End Sub)
-
-
-    'Finish other definitions
-
-    For Each elt In _Building.Elements
-      _ExtraTools.GetAugmentedObject(elt, undoChanges)
-    Next
+      'Finish room and flat definitions
+      Dim undoChanges = New List(Of UndoableChange)
+      _Building.Rooms.ToList.ForEach(
+        Sub(r As Room)
+          _ExtraTools.GetAugmentedObject(r, undoChanges)
+        End Sub)
 
 
-    ' With no collected changes, no command is run.
-    If undoChanges.Count > 0 Then
-      Dim undoCmd As New Command(undoChanges, "", Nothing, Nothing)
-      undoCmd.Execute(False)
-    End If
+      'Finish other definitions
 
-    ' Geometry is initialised only after every element has been finished and augmented.
-    _Building.InitializeGeometry(New List(Of Element))
-
-    RaiseEvent GenericEvent(Me, "ResketchAll", True)
-    RaiseEvent GenericEvent(Me, "ReloadConstructionTypesTree", True)
-
-    ' The first flat, room and floor become active. An empty collection leaves the previous active
-    ' value in place.
-    If _Building.Flats.Count > 0 Then
-      _Building.ActiveFlat = _Building.Flats(0)
-    End If
-    If _Building.Rooms.Count > 0 Then
-      _Building.ActiveRoom = _Building.Rooms(0)
-    End If
-
-    If _Building.Floors.Count > 0 Then
-      _Building.ActiveFloor = _Building.Floors(0)
-    End If
-
-    _FloorManager.ReloadFloors()
+      For Each elt In _Building.Elements
+        _ExtraTools.GetAugmentedObject(elt, undoChanges)
+      Next
 
 
-    _Container.Cursor = Cursors.Arrow
-    waitForm.Close()
+      ' With no collected changes, no command is run.
+      If undoChanges.Count > 0 Then
+        Dim undoCmd As New Command(undoChanges, "", Nothing, Nothing)
+        undoCmd.Execute(False)
+      End If
+
+      ' Geometry is initialised only after every element has been finished and augmented.
+      _Building.InitializeGeometry(New List(Of Element))
+
+      RaiseEvent GenericEvent(Me, "ResketchAll", True)
+      RaiseEvent GenericEvent(Me, "ReloadConstructionTypesTree", True)
+
+      ' The first flat, room and floor become active. An empty collection leaves the previous active
+      ' value in place.
+      If _Building.Flats.Count > 0 Then
+        _Building.ActiveFlat = _Building.Flats(0)
+      End If
+      If _Building.Rooms.Count > 0 Then
+        _Building.ActiveRoom = _Building.Rooms(0)
+      End If
+
+      If _Building.Floors.Count > 0 Then
+        _Building.ActiveFloor = _Building.Floors(0)
+      End If
+
+      _FloorManager.ReloadFloors()
+
+
+    Finally
+      _Container.Cursor = Cursors.Arrow
+      waitForm.Close()
+    End Try
 
     'Update the UI
     ConstructionTypeModified(_Building.ConstructionTypes.FirstOrDefault, "")
