@@ -85,7 +85,7 @@ Public MustInherit Class FlatManager
                 End If
 
                 ' Under unit tests no dialog is shown and res stays Yes.
-                If (Not TSystem.UnitTestsUtil.InUnitTests) Then res = MsgBox(msg, vbYesNo + vbCritical + vbQuestion)
+                If (Not TSystem.UnitTestsUtil.InUnitTests) Then res = MsgBox(msg, vbYesNo + vbCritical)
                 If (res <> MsgBoxResult.Yes) Then
                     Return
                 End If
