@@ -307,16 +307,17 @@ Public NotInheritable Class FloorManager
          Return
       End If
 
-      Dim aFrm As New frmGetFloorProperties(building, Nothing)
-      ' Under unit tests the dialog is not shown, and the form's values are read without user
-      ' input.
-      If UnitTestsUtil.InUnitTests OrElse aFrm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-         Dim newFloor As Floor = CType(extraTools.Project, IProjectWithBuilding).GetNewFloor(aFrm.FloorName, aFrm.FloorElevation)
-         newFloor.Height = aFrm.FloorHeight
-         Dim cmd As New AddFloorCommand(building, newFloor, building.ActiveFloor, _Strings.LocalizedString("AddFloor"))
-         RaiseEvent UndoableCommand(cmd)
-         ReloadFloors()
-      End If
+      Using aFrm As New frmGetFloorProperties(building, Nothing)
+         ' Under unit tests the dialog is not shown, and the form's values are read without user
+         ' input.
+         If UnitTestsUtil.InUnitTests OrElse aFrm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Dim newFloor As Floor = CType(extraTools.Project, IProjectWithBuilding).GetNewFloor(aFrm.FloorName, aFrm.FloorElevation)
+            newFloor.Height = aFrm.FloorHeight
+            Dim cmd As New AddFloorCommand(building, newFloor, building.ActiveFloor, _Strings.LocalizedString("AddFloor"))
+            RaiseEvent UndoableCommand(cmd)
+            ReloadFloors()
+         End If
+      End Using
    End Sub
 
    Public Sub DeleteFloor(ByVal floor As Floor)
@@ -347,16 +348,17 @@ Public NotInheritable Class FloorManager
    End Sub
 
    Public Sub EditFloor(ByVal floor As Floor)
-      Dim aFrm As New frmGetFloorProperties(building, floor)
-      If aFrm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-         Dim UndoCmd As New ModifyFloorCommand(building, floor,
-                                               _Strings.LocalizedString("ModifyFloor"),
-                                               aFrm.FloorName, aFrm.FloorElevation,
-                                               aFrm.FloorHeight, aFrm.FloorNetHeight)
-         RaiseEvent UndoableCommand(UndoCmd)
-         ' Raised for the active floor, whichever floor was edited. The tabs are not rebuilt here.
-         RaiseEvent SelectFloor(building.ActiveFloor)
-      End If
+      Using aFrm As New frmGetFloorProperties(building, floor)
+         If aFrm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Dim UndoCmd As New ModifyFloorCommand(building, floor,
+                                                  _Strings.LocalizedString("ModifyFloor"),
+                                                  aFrm.FloorName, aFrm.FloorElevation,
+                                                  aFrm.FloorHeight, aFrm.FloorNetHeight)
+            RaiseEvent UndoableCommand(UndoCmd)
+            ' Raised for the active floor, whichever floor was edited. The tabs are not rebuilt here.
+            RaiseEvent SelectFloor(building.ActiveFloor)
+         End If
+      End Using
    End Sub
 
    Public Sub ReloadFloors()
