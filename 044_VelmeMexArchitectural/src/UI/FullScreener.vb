@@ -28,6 +28,7 @@ Public Class FullScreener
     ' Runs only once the modal window has closed; adding the panel here also takes it back out of
     ' that window.
     _ReturnToThisContainer.Controls.Add(PanelToMakeFullScreen)
+    Fs.Dispose()
 
   End Sub
 
