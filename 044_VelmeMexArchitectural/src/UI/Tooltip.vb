@@ -27,9 +27,9 @@ Public Class Tooltip
         Me._control = Control
 
         ' Point is a structure, so Nothing means (0,0); an explicitly passed (0,0) also falls back
-        ' to the control's location.
+        ' to the control's own origin.
         If position = Nothing Then
-            Me._position = Me._control.Location
+            Me._position = Drawing.Point.Empty
         Else
             Me._position = position
         End If
