@@ -177,7 +177,30 @@ Namespace UI
         End Sub
 
         Public Sub SetBuilding(building As Building)
+            RemoveHandler _Building.SelectionChanged, AddressOf BuildingSelectionChangedHandler
+            RemoveHandler _Building.NorthAngleModified, AddressOf ResketchSolarPaths
+            RemoveHandler _Building.LocationModified, AddressOf ResketchSolarPaths
+            For Each c As ConstructionType In _Building.ConstructionTypes
+                RemoveHandler c.Modified, AddressOf ConstructionTypeModified
+            Next
+            For Each o As OpeningType In _Building.OpeningTypes
+                RemoveHandler o.Modified, AddressOf OpeningTypeModified
+            Next
+
             _Building = building
+
+            AddHandler _Building.SelectionChanged, AddressOf BuildingSelectionChangedHandler
+            AddHandler _Building.NorthAngleModified, AddressOf ResketchSolarPaths
+            AddHandler _Building.LocationModified, AddressOf ResketchSolarPaths
+            For Each c As ConstructionType In _Building.ConstructionTypes
+                AddHandler c.Modified, AddressOf ConstructionTypeModified
+            Next
+            For Each o As OpeningType In _Building.OpeningTypes
+                AddHandler o.Modified, AddressOf OpeningTypeModified
+            Next
+
+            Selected.Clear()
+            SketchAll()
         End Sub
 
         Private Sub InitializeToolstrip(Container As Control)
@@ -1263,7 +1286,7 @@ Namespace UI
             Document.LensAngle = CDbl(_Building.ViewSettings.PerspectiveLensAngle)
 
             Document.ToolTipDispProps.ToolTipAligment = System.Drawing.StringAlignment.Near
-            Document.ToolTipDispProps.BkColor = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.B, Color.AliceBlue.G)
+            Document.ToolTipDispProps.BkColor = Color.FromArgb(180, Color.AliceBlue.R, Color.AliceBlue.G, Color.AliceBlue.B)
             Document.ToolTipDispProps.FrameColor = Color.Blue
         End Sub
 
@@ -1546,10 +1569,11 @@ Namespace UI
                     Dim save_ = ""
                     ' The model is written as an AutoCAD R2000 DWG. On failure, save_ carries the
                     ' text shown in the error box.
-                    If vdUtil.Documents.SaveDocumentWithDialog(Document, Filename, "", "", AutoCADVersions.R2000, save_) = Windows.Forms.DialogResult.OK Then
+                    Dim saveResult = vdUtil.Documents.SaveDocumentWithDialog(Document, Filename, "", "", AutoCADVersions.R2000, save_)
+                    If saveResult = Windows.Forms.DialogResult.OK Then
                         MessageBox.Show(_Strings.LocalizedString("SaveSuccess"), _Strings.LocalizedString("SaveToFile"), MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    Else
-                        MessageBox.Show(_Strings.LocalizedString("SaveFail"), _Strings.LocalizedString("SaveToFile") & vbNewLine & save_, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    ElseIf saveResult <> Windows.Forms.DialogResult.Cancel OrElse save_ <> "" Then
+                        MessageBox.Show(_Strings.LocalizedString("SaveFail") & vbNewLine & save_, _Strings.LocalizedString("SaveToFile"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
                 Case "img3d"
                     Dim sfd As New System.Windows.Forms.SaveFileDialog
@@ -1563,8 +1587,16 @@ Namespace UI
 
                     Dim dlg As New Drawings.UI.frmEditImageResolution(Application.Current.Language, 1920, 1080)
                     If dlg.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
-                    Dim bmp = Drawings.Export.DocumentToImage(Document, dlg.ImageWidth, dlg.ImageHeight, False)
-                    bmp.Save(sfd.FileName)
+                    Using bmp = Drawings.Export.DocumentToImage(Document, dlg.ImageWidth, dlg.ImageHeight, False)
+                        Select Case sfd.FilterIndex
+                            Case 2
+                                bmp.Save(sfd.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                            Case 3
+                                bmp.Save(sfd.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+                            Case Else
+                                bmp.Save(sfd.FileName, System.Drawing.Imaging.ImageFormat.Png)
+                        End Select
+                    End Using
                     ' The saved image is opened with the shell's default program.
                     Process.Start(sfd.FileName)
                 Case "print3d"
@@ -1627,6 +1659,7 @@ Namespace UI
                                  If s Is Nothing Then Exit Sub
                                  figures.AddRange(s.Figures)
                              End Sub)
+            If figures.Count = 0 Then Exit Sub
 
             Dim vdSel As New vdSelection()
             For Each fig In figures
@@ -1967,11 +2000,11 @@ Namespace UI
 
         Private Sub ApplyOpacity(sketch As Sketches.Sketch)
             If _ExtraTools.GetElementGroupings Is Nothing Then Exit Sub
-            ' At sketch time only the first extra-tools grouping that matches the element is used.
-            ' The per-floor groupings added in EditOpacity3D are not consulted here.
-            Dim grouping = _ExtraTools.GetElementGroupings.FirstOrDefault(Function(g) g.Selector(sketch.Element))
-            If grouping Is Nothing Then Exit Sub
-            Dim opacity = _Building.ViewSettings.GetElementGroupOpacity(grouping.Key)
+            ' At sketch time every matching extra-tools grouping and per-floor grouping is used,
+            ' and their percentages are multiplied as in EditOpacity3D.
+            Dim groupings = _ExtraTools.GetElementGroupings.ToList()
+            groupings.AddRange(_Building.Floors.Select(Function(f) New ElementGrouping(f.guid.ToString, f.Name, Function(e) e.Floor Is f)).ToList())
+            Dim opacity = CInt(100 * groupings.Where(Function(g) g.Selector(sketch.Element)).Aggregate(1.0, Function(p, g) p * _Building.ViewSettings.GetElementGroupOpacity(g.Key) / 100))
             ' A value of 100 leaves the sketch untouched, so only non-default opacities touch the
             ' figures.
             If opacity <> 100 Then
@@ -2011,8 +2044,9 @@ Namespace UI
             For Each e In _Building.Elements
                 Dim s = _Sketches.SingleOrDefault(Function(sk) sk.Element Is e)
 
-                ' This expects exactly one sketch per element. An element without a sketch makes s
-                ' Nothing here.
+                ' This expects at most one sketch per element. An element without a sketch is
+                ' skipped.
+                If s Is Nothing Then Continue For
                 Dim entities = New vdEntities(s.Figures.ToArray())
 
                 Dim product = New vdIFC.vdIFCProduct(_vd.ActiveDocument, e.Name, "test", vdIFC.vdIFCProduct.IfcElementTypeName.IfcCenterLineProfileDef, entities)
