@@ -85,10 +85,11 @@ Public Class frmGetFloorProperties
 
             If Not VelmeMex.Applications.Application.Current.Language.ToLowerInvariant = "greek" Then
                 suffix = "th"
-                ' The English suffix follows the last digit only, e.g. 22 gives "22nd".
+                ' The English suffix follows the last digit, e.g. 22 gives "22nd", except that 11 to 13 take "th".
                 If NewFloorNumber.ToString.EndsWith("1") Then suffix = "st"
                 If NewFloorNumber.ToString.EndsWith("2") Then suffix = "nd"
                 If NewFloorNumber.ToString.EndsWith("3") Then suffix = "rd"
+                If NewFloorNumber Mod 100 >= 11 AndAlso NewFloorNumber Mod 100 <= 13 Then suffix = "th"
             End If
 
             NewFloorName = $"{NewFloorNumber.ToString}{suffix} {Me._Strings.LocalizedString("Floor_").Trim}"
@@ -150,10 +151,10 @@ Public Class frmGetFloorProperties
     End Property
 
     ''' <summary>
-    ''' Elevation and height changes also run this check, but only the name decides whether OK is
+    ''' Elevation, height and net height changes also run this check, but only the name decides whether OK is
     ''' enabled.
     ''' </summary>
-    Private Sub TextFloorName_TextChanged(sender As Object, e As EventArgs) Handles TextFloorName.TextChanged, nmElevation.ValueChanged, nmHeight.ValueChanged
+    Private Sub TextFloorName_TextChanged(sender As Object, e As EventArgs) Handles TextFloorName.TextChanged, nmElevation.ValueChanged, nmHeight.ValueChanged, nmNetHeight.ValueChanged
 
         If _lChangeByCode Then Return
         Me.OK_Button.Enabled = Me.IsValidFloorName(Me.TextFloorName.Text)
