@@ -13,6 +13,9 @@ Public Class frmModelSettings
         ' Colours are loaded before the ColorChanged handlers are attached, so filling the pickers
         ' does not write back into ModelSettings.
         UpdateForm()
+        Dim originalEditor2dBack = ModelSettings.Instance.Editor2dBackColor
+        Dim originalEditor2dGrid = ModelSettings.Instance.Editor2dGridColor
+        Dim originalViewer3dBack = ModelSettings.Instance.Viewer3dBackColor
         AddColorPickerHandlers()
         Dim list = New XControlList(Me, $"Architectural\{Name}", False)
         list.Localize(Application.Current.Language)
@@ -28,6 +31,9 @@ Public Class frmModelSettings
                                            ' Reverts every recorded command after the dialog
                                            ' result is set.
                                            cancellationHandler.UndoAll()
+                                           ModelSettings.Instance.Editor2dBackColor = originalEditor2dBack
+                                           ModelSettings.Instance.Editor2dGridColor = originalEditor2dGrid
+                                           ModelSettings.Instance.Viewer3dBackColor = originalViewer3dBack
                                        End Sub
 
         AddHandler buttonOk.Click, Sub(sender, args)
