@@ -204,6 +204,11 @@ Public Class frmPreviewFloorPlanDrawing
         UseWaitCursor = False
     End Sub
 
+    ''' <summary>
+    ''' One cursor serves every drawing load, so its icon handle is made only once.
+    ''' </summary>
+    Private Shared _ArrowCursor As Cursor
+
     Private originalColors As Dictionary(Of vdFigure, Color)
     Private originalPenColors As Dictionary(Of vdFigure, vdColor)
     Private Sub InitializeDocument()
@@ -238,7 +243,8 @@ Public Class frmPreviewFloorPlanDrawing
         vd.SetLayoutStyle(vdControls.vdFramedControl.LayoutStyle.LayoutTab, False)
 
 
-        vd.BaseControl.SetCustomMousePointer(New Cursor(Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon))
+        If _ArrowCursor Is Nothing Then _ArrowCursor = New Cursor(Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon)
+        vd.BaseControl.SetCustomMousePointer(_ArrowCursor)
         vd.BringToFront()
     End Sub
 
@@ -247,7 +253,7 @@ Public Class frmPreviewFloorPlanDrawing
             ' Every model entity must be a vdFigure, because Cast throws otherwise. The loops over
             ' Entities typed As vdFigure rely on the same rule.
             For Each f In Document.Model.Entities.Cast(Of vdFigure)()
-                f.PenColor = originalPenColors(f)
+                f.PenColor = CType(originalPenColors(f).Clone(), vdColor)
                 f.Update()
             Next
         Else
@@ -387,7 +393,7 @@ Public Class frmPreviewFloorPlanDrawing
                 Dim p As New gPoint(CType(act, BaseAction).OrthoPoint)
                 Dim f As New frmGetNumberDouble(Me("DistanceLength"), Me("Length"), 0, 200, 1, 10, 3)
 
-                If f.ShowDialog() = DialogResult.OK Then
+                If f.ShowDialog() = DialogResult.OK AndAlso f.Value > 0 AndAlso _FirstPoint.Distance2D(p) > 0 Then
                     Dim dist As Double = _FirstPoint.Distance2D(p)
                     Dim realDist As Double = f.Value
                     ' The factor is the typed real length over the picked distance, multiplied
@@ -396,12 +402,15 @@ Public Class frmPreviewFloorPlanDrawing
                     ' that ratio.
                     _Scale *= realDist / dist
                     UpdateScale()
+                    UpdateBoundingBox()
+                    UpdateWarnings()
                     ResetVDrawAction()
                     StatusText = Me("ScaleSet")
                     ButtonSetScale.Visible = True
                 Else
                     ResetVDrawAction()
                 End If
+                f.Dispose()
             Case Else
 
         End Select
@@ -481,6 +490,7 @@ Public Class frmPreviewFloorPlanDrawing
         If e.Button <> MouseButtons.Left Then Return
         If ViewAction Then Return
         Dim act As ActionManager = CType(Document.ActiveLayOut.ActiveAction, ActionManager)
+        StatusText = String.Empty
 
         Select Case _ActionType
             Case ActionTypes.SetScale
@@ -489,7 +499,6 @@ Public Class frmPreviewFloorPlanDrawing
                 SetPointZeroMouseUp(act)
         End Select
 
-        StatusText = String.Empty
         _MouseDownPoint = Nothing
     End Sub
 
