@@ -127,7 +127,7 @@ Public Class frmPreviewFloorPlanImage
         ' that document.
         imgdef.SetUnRegisterDocument(Document)
         imgdef.setDocumentDefaults()
-        Document.Model.Entities.AddItem(imgdef)
+        Document.Images.AddItem(imgdef)
 
         ' Create the Image.
         Dim img As vdImage = New vdImage
@@ -144,8 +144,7 @@ Public Class frmPreviewFloorPlanImage
 
         ' Set the floor plan bounding box.
         Dim bbox = VelmeMex.vdUtil.Documents.GetBoundingBox(Document, False)
-        ' The bounds come from every entity in the model, which at this point is only the image
-        ' definition and the image.
+        ' The bounds come from every entity in the model, which at this point is only the image.
         _FloorPlan.LowerLeft = New VelmeMex.Geometry.Point(bbox.Left, bbox.Bottom, 0, -1, -1)
         _FloorPlan.TopRight = New VelmeMex.Geometry.Point(bbox.Right, bbox.Top, 0, -1, -1)
     End Sub
@@ -258,6 +257,10 @@ Public Class frmPreviewFloorPlanImage
                 ' are in drawing units at the current scale.
                 Dim imageLength As Double = _ClickedPoints.First.Distance2D(p)
                 Dim userLength As Double = frmDist.Value
+                If imageLength = 0 Then
+                    LabelNote.Text = ""
+                    Exit Sub
+                End If
 
                 ' The scale is corrected by the ratio of the entered length to the picked length.
                 ' For example, at scale 10, points 50 units apart with an entered length of 5 give
