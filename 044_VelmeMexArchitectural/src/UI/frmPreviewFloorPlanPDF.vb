@@ -228,6 +228,7 @@ Public Class frmPreviewFloorPlanPDF
                 ResetVDrawAction()
                 LabelNote.Text = ""
             End If
+            frm.Dispose()
         End If
     End Sub
 
@@ -375,6 +376,7 @@ Public Class frmPreviewFloorPlanPDF
         If CurrentPage = 1 Then Exit sub
         CurrentPage -= 1
         LoadDocument()
+        LoadLayers()
         Document.Redraw(True)
     End Sub
 
@@ -383,6 +385,7 @@ Public Class frmPreviewFloorPlanPDF
         If CurrentPage = TotalPages Then Exit sub
         CurrentPage += 1
         LoadDocument()
+        LoadLayers()
         Document.Redraw(True)
     End Sub
 
