@@ -169,11 +169,13 @@ Public Class pnlBuildingModel
     ''' then gets back its own saved view centre and size.
     ''' </summary>
     Private Sub ResketchAfterUnitsChanged()
-        _Viewer3D.SketchAll(False)
-        _Building.ViewSettings.ViewCenter3D = New Point(_Viewer3D.Document.ActiveLayOut.ViewCenter, _Building.LengthUnit, -1)
-        _Building.ViewSettings.ViewSize3D = _Viewer3D.Document.ActiveLayOut.ViewSize
-        _Building.ViewSettings.View3DMatrix = _Viewer3D.Document.ActiveLayOut.World2ViewMatrix.ToString
-        _Viewer3D.RedrawDocument()
+        If _Viewer3D IsNot Nothing Then
+            _Viewer3D.SketchAll(False)
+            _Building.ViewSettings.ViewCenter3D = New Point(_Viewer3D.Document.ActiveLayOut.ViewCenter, _Building.LengthUnit, -1)
+            _Building.ViewSettings.ViewSize3D = _Viewer3D.Document.ActiveLayOut.ViewSize
+            _Building.ViewSettings.View3DMatrix = _Viewer3D.Document.ActiveLayOut.World2ViewMatrix.ToString
+            _Viewer3D.RedrawDocument()
+        End If
 
         For Each fs As FloorSketch In _Editor2D.FloorSketches
             fs.SketchAll()
@@ -235,7 +237,7 @@ Public Class pnlBuildingModel
                     adds.Add(room)
                 Next
                 _Editor2D.ActiveFloorSketch.Resketch(rooms, rooms, adds, True, True)
-                _Viewer3D.Resketch(rooms, rooms, adds)
+                _Viewer3D?.Resketch(rooms, rooms, adds)
             Case "redrawextraelements3d"
                 Dim noRooms As New List(Of Element)
                 Dim modifies As New List(Of Element)
@@ -244,7 +246,7 @@ Public Class pnlBuildingModel
                         noRooms.Add(x)
                     End If
                 Next
-                _Viewer3D.Resketch(modifies, modifies, noRooms)
+                _Viewer3D?.Resketch(modifies, modifies, noRooms)
             Case "projectchanged"
                 RaiseEvent DataChanged(Nothing, Me)
             Case Else
@@ -351,7 +353,7 @@ Public Class pnlBuildingModel
                                             If autoSelect Then
                                                 If Not _Building.ActiveFloor Is element.Floor Then _Building.ActiveFloor = element.Floor
                                                 _Building.ActiveFloor.SetSelected({element}.ToList, SelectionModifier.ReplaceCurrentSelection, True)
-                                                _Viewer3D.SetSelected({element}.ToList)
+                                                _Viewer3D?.SetSelected({element}.ToList)
                                             End If
                                             If autoFocusIn2D Then _Editor2D.ActiveFloorSketch.ZoomTo({element}.ToList)
                                             If autoFocusIn3D Then _Viewer3D.ZoomTo({element}.ToList)
@@ -659,7 +661,7 @@ Public Class pnlBuildingModel
 
         Dim msg As DialogResult = vdUtil.Documents.SaveDocumentWithDialog(document, DefaultFileName, DefaultExportFolder, _DrawingFormStrings.LocalizedString("Export_as_DWG"), Global.VelmeMex.Drawings.Constants.AutoCADVersions.vR2000, FullFileName)
         If msg = DialogResult.OK Then
-            MsgBox(StringFunctions.Merge(_Strings.LocalizedString("Msg_CreatedDWGSuccessfuly"), "", vbNewLine, DefaultFileName, vbNewLine), MsgBoxStyle.Information)
+            MsgBox(StringFunctions.Merge(_Strings.LocalizedString("Msg_CreatedDWGSuccessfuly"), "", vbNewLine, FullFileName, vbNewLine), MsgBoxStyle.Information)
         ElseIf msg = DialogResult.Abort Then
             MsgBox(StringFunctions.Merge(_Strings.LocalizedString("UnknownErrorCreate"), "", vbNewLine, DefaultFileName, vbNewLine), MsgBoxStyle.Critical)
         End If
@@ -703,6 +705,7 @@ Public Class pnlBuildingModel
 
         RestoreSelection(SelectedBeforePrint)
         RemoveHandler _PrintPreviewForm.OpenEmbeddedFilesManager, AddressOf OpenEmbeddedFilesManager
+        _PrintPreviewForm.Dispose()
     End Sub
 
     ''' <summary>
@@ -821,7 +824,7 @@ Public Class pnlBuildingModel
         If String.IsNullOrWhiteSpace(filename) Then Exit Sub
         Try
             UseWaitCursor = True
-            If fileType.ToLowerInvariant = "dwg" Then ExplodeLegendBlock(_PrintPreviewForm.FullDocument)
+            If fileType.ToLowerInvariant <> "pdf" Then ExplodeLegendBlock(_PrintPreviewForm.FullDocument)
             _PrintPreviewForm.GripsVisible(False)
 
             Dim p = _PrintPreviewForm.FullDocument.ActiveLayOut.Printer
@@ -833,6 +836,7 @@ Public Class pnlBuildingModel
             If r Then AskOpenSavedFile(filename)
             p = Nothing
         Catch ex As Exception
+            MsgBox(StringFunctions.Merge(_Strings.LocalizedString("UnknownErrorCreate"), "", vbNewLine, filename, vbNewLine), MsgBoxStyle.Critical)
         Finally
             UseWaitCursor = False
         End Try
