@@ -192,7 +192,7 @@ Public Class pnlDrawingEditor
         With r
             .Tools.Add(New Toolsets.Button("DrawPrint", "", Strings.LocalizedString("Tool_VDPrint"), "Common\print_16.png", "Common\print_16.png", Tool.ToolSize.Small, "", True, True))
             .Tools.Add(New Toolsets.Button("DrawPDF", "", Strings.LocalizedString("Tool_VDPDF"), "Common\pdf.png", "Common\pdf.png", Tool.ToolSize.Small, "", True, True))
-            .Tools.Add(New Toolsets.Button("DrawDWG", "", Strings.LocalizedString("Tool_VDDWG"), "Common\dwg.png", "Commo\dwg.png", Tool.ToolSize.Small, "", True, True))
+            .Tools.Add(New Toolsets.Button("DrawDWG", "", Strings.LocalizedString("Tool_VDDWG"), "Common\dwg.png", "Common\dwg.png", Tool.ToolSize.Small, "", True, True))
 
             .ToolsLayoutDirection = RibbonGroup.LayoutDirection.Vertical
         End With
@@ -734,11 +734,11 @@ Public Class pnlDrawingEditor
     Private Sub ExportDocument(cmd As String)
         ' A tool key containing "print" (drawprint or drawprintsettings) is passed as True to the
         ' preview.
-        Dim f = New frmPrintPreview(Document, PrintSettings, CType(1000, DUnit), Nothing, Nothing, False, True, Nothing, cmd.ToLowerInvariant.Contains("print"), True, True, True, "", True, "OK")
 
         If cmd.ToLowerInvariant = "drawdwg" Then
             ExportDWG()
         Else
+            Dim f = New frmPrintPreview(Document, PrintSettings, CType(1000, DUnit), Nothing, Nothing, False, True, Nothing, cmd.ToLowerInvariant.Contains("print"), True, True, True, "", True, "OK")
 
             ' On the first export, the paper defaults to A4 landscape and the drawn area to the
             ' document's bounding box. A zero width or height is clamped to 1, so a drawing made
@@ -798,7 +798,7 @@ Public Class pnlDrawingEditor
                             Case DialogResult.OK
                                 If MsgBox(Strings.LocalizedString("Msg_CreatedSuccessfuly", vbCrLf & suggestedFileName & vbCrLf), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = vbYes Then
                                     Try
-                                        Process.Start(suggestedFileName)
+                                        Process.Start(FullFileName)
                                     Catch ex As Exception
                                         MsgBox(Strings.LocalizedString("Msg_UnknownError", vbCrLf & suggestedFileName & vbCrLf), MsgBoxStyle.Critical)
                                     End Try
@@ -810,6 +810,7 @@ Public Class pnlDrawingEditor
                 End Select
 
             End If
+            f.Dispose()
 
         End If
 
@@ -889,6 +890,7 @@ Public Class pnlDrawingEditor
             Document.Redraw(True)
 
         End If
+        dc.Dispose()
     End Sub
 
     ''' <summary>
@@ -923,7 +925,7 @@ Public Class pnlDrawingEditor
                 Case Windows.Forms.Keys.Delete
                     ' Selected figures are flagged Deleted rather than removed from the entity
                     ' collection. The selection is then cleared so they are not left selected.
-                    If Document IsNot Nothing AndAlso Document.Selections.Count > 1 Then
+                    If Document IsNot Nothing AndAlso Document.Selections.Count > 0 Then
                         For Each selection As vdSelection In Document.Selections
                             For Each fig As vdFigure In selection
                                 fig.Deleted = True
