@@ -201,7 +201,9 @@ Public Class pnlLibThermalBridges : Inherits UserControl
 
             End With
             MyTree.Nodes.Clear()
+            Dim OldImages = MyTree.ImageList
             MyTree.ImageList = MyImages
+            If OldImages IsNot Nothing Then OldImages.Dispose()
             For Each oCategory In LibVelmeMex.Categories
                 ' Node keys are "C:" or "T:" followed by the guid. AfterSelect, Action and
                 ' GetNodeCategory branch on the first letter.
@@ -613,6 +615,7 @@ Public Class pnlLibThermalBridges : Inherits UserControl
                 splitTBridge.Panel1.Controls.Add(vd)
 
                 _TBridge = CType(e.Node.Tag, Architectural.Libraries.ThermalBridge)
+                _xTBridgesPropGrid.ReadOnly_ = Not CanEdit
                 _xTBridgesPropGrid.Source = _TBridge
                 UpdateControls()
 
