@@ -36,10 +36,11 @@ Public Class frmSelectSymbol
     End Property
 
     Private Sub ButtonSelectFolder_Click(sender As Object, e As EventArgs) Handles ButtonSelectFolder.Click
-        Dim dlog = New FolderBrowserDialog
-        ' If the folder dialog is cancelled, the panel keeps its current folder.
-        If dlog.ShowDialog <> DialogResult.OK Then Return
-        Me.innerPanel.LoadFolder(New System.IO.DirectoryInfo(dlog.SelectedPath), "")
+        Using dlog = New FolderBrowserDialog
+            ' If the folder dialog is cancelled, the panel keeps its current folder.
+            If dlog.ShowDialog <> DialogResult.OK Then Return
+            Me.innerPanel.LoadFolder(New System.IO.DirectoryInfo(dlog.SelectedPath), "")
+        End Using
     End Sub
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
