@@ -156,10 +156,10 @@ Public Class BufferTankModel : Inherits VelmeMex.Products.Model
 
     Public Function GetHeatExchangers() As List(Of HeatExchanger)
         Dim lExchangers As List(Of HeatExchanger) = New List(Of HeatExchanger)
-        For i As Integer = 0 To CInt(BufferTankTable.NumberOfHeatExchangers)
+        For i As Integer = 0 To CInt(BufferTankTable.NumberOfHeatExchangers) - 1
             ' Exchangers are read through reflection by property name, so HeatExchanger1 to
             ' HeatExchanger3 must keep these exact names; a rename fails only at run time. The
-            ' loop bound is inclusive and no property exists past HeatExchanger3.
+            ' loop stops one below the count and no property exists past HeatExchanger3.
             lExchangers.Add(DirectCast(Me.GetType().GetProperty(String.Format("HeatExchanger{0}", i + 1)).GetValue(Me), HeatExchanger))
         Next
         Return lExchangers
