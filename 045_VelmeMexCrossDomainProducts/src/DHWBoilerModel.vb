@@ -516,7 +516,7 @@ Public Class DHWBoilerModel
                         Port4.GetVectorOnSurface(Center, 0, Diameter / 1000, Diameter / 1000, Height / 1000,
                                                  ModelConnection.Directions.Down)
                 Dim myConnectionPort As New ConnectionPort(myLine, Port4, ModelConnection.Directions.Down,
-                                                           ConnectionPort.ConnectionTypes.Inlet,
+                                                           ConnectionPort.ConnectionTypes.Outlet,
                                                            Piping.Elements.PipeRunningFluid.SolarBoilerWaterCool,
                                                            Color.Orange, Name & " Port4")
                 If InletBoilerPairPort Is Nothing Then
@@ -530,7 +530,7 @@ Public Class DHWBoilerModel
                     Port2.GetVectorOnSurface(Center, 0, Diameter / 1000, Diameter / 1000, Height / 1000,
                                              ModelConnection.Directions.Down)
                 Dim myConnectionPort As New ConnectionPort(myLine, Port2, ModelConnection.Directions.Down,
-                                                           ConnectionPort.ConnectionTypes.Inlet,
+                                                           ConnectionPort.ConnectionTypes.Outlet,
                                                            Piping.Elements.PipeRunningFluid.SolarBoilerWaterCool,
                                                            Color.Orange, Name & " Port2")
                 If InletBoilerPairPort Is Nothing Then
