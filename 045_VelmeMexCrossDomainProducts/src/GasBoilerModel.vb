@@ -466,7 +466,7 @@ Public Class GasBoilerModel
         Get
             Dim p2 As Geometry.Line = Port2.GetVectorOnSurface(Center, 0, Length / 1000 _
               , Depth / 1000, Height / 1000, ModelConnection.Directions.Inward)
-            Dim cp As New ConnectionPort(p2, Port2, ModelConnection.Directions.Inward, ConnectionPort.ConnectionTypes.GetFemale, Piping.Elements.PipeRunningFluid.Gas, Color.Red, "Outlet")
+            Dim cp As New ConnectionPort(p2, Port2, ModelConnection.Directions.Inward, ConnectionPort.ConnectionTypes.GetFemale, Piping.Elements.PipeRunningFluid.Water, Color.Red, "Outlet")
             If PairPort Is Nothing Then
                 ' This pairs the same way as the inlet does. The inlet built here receives
                 ' this port and returns without recursing further.
