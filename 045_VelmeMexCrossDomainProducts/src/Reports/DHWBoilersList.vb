@@ -390,8 +390,8 @@ Namespace Reports
 
                 .AddCell(_Strings.LocalizedString("No"), Nothing, , , , 1, 3, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F)
                 .AddCell(_Strings.LocalizedString("Model"), Nothing, , , , 1, 3, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F)
-                .AddCell(_Strings.LocalizedString("Port3"), Nothing, , , , 5, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F)
-                .AddCell(_Strings.LocalizedString("Port4"), Nothing, , , , 5, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F)
+                .AddCell(_Strings.LocalizedString("Port1"), Nothing, , , , 5, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F)
+                .AddCell(_Strings.LocalizedString("Port2"), Nothing, , , , 5, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F)
 
                 ' Side and DN take two rows each, so the unit row below supplies only six cells:
                 ' h, φ and z for each of the two ports.
