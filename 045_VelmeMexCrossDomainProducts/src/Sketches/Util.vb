@@ -12,6 +12,8 @@ Namespace Sketches
 
 Public Class Util
 
+    Private Shared _blackArrowCursor As Cursor
+
     Public Shared Sub Update3DDrawing(Model As Model, vd As VectorDrawBaseControl, ByRef HasDrawing As Boolean, RenderMode As Drawings.ViewTypes3D, Optional extraParameters As Object = Nothing)
         If (vd.ActiveDocument Is Nothing) Then Exit Sub
 
@@ -21,7 +23,12 @@ Public Class Util
         ' stacking figures on top of it.
         vd.ActiveDocument.Model.Entities.RemoveAll()
         vd.BringToFront()
-        vd.SetCustomMousePointer(New Cursor(VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap().GetHicon()))
+        If _blackArrowCursor Is Nothing Then
+            Using bmp = VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap()
+                _blackArrowCursor = New Cursor(bmp.GetHicon())
+            End Using
+        End If
+        vd.SetCustomMousePointer(_blackArrowCursor)
 
         ' A model of any other type still gets its entities cleared and the zoom below, leaving an
         ' empty view.
