@@ -45,18 +45,17 @@ Public Class Blocks
 
         ' Safety check - create the layer if it does not already exist
         If sLayer IsNot Nothing Then
-            ' When the named layer is missing it is created but not made active. Only an existing
-            ' layer becomes the active layer. Callers in this class never pass sLayer, so they
-            ' select the layer themselves.
+            ' The named layer, created when it is missing, becomes the active layer. Callers in this
+            ' class never pass sLayer, so they select the layer themselves.
             If sLayer.Trim() <> "" Then
                 Dim Layer As vdLayer
                 Layer = doc.Layers.FindName(sLayer)
                 If Layer Is Nothing Then
                     ' Layer does not exist - create it
                     doc.Layers.Add(sLayer)
-                Else
-                    doc.ActiveLayer = Layer
+                    Layer = doc.Layers.FindName(sLayer)
                 End If
+                doc.ActiveLayer = Layer
             End If
         End If
 
@@ -98,9 +97,9 @@ Public Class Blocks
                 If Layer Is Nothing Then
                     ' Layer does not exist - create it
                     Document.Layers.Add(sLayer)
-                Else
-                    Document.ActiveLayer = Layer
+                    Layer = Document.Layers.FindName(sLayer)
                 End If
+                Document.ActiveLayer = Layer
             End If
         End If
 
@@ -159,9 +158,9 @@ Public Class Blocks
                 If Layer Is Nothing Then
                     ' Layer does not exist - create it
                     Document.Layers.Add(sLayer)
-                Else
-                    Document.ActiveLayer = Layer
+                    Layer = Document.Layers.FindName(sLayer)
                 End If
+                Document.ActiveLayer = Layer
             End If
         End If
 
@@ -214,9 +213,9 @@ Public Class Blocks
                 If Layer Is Nothing Then
                     ' Layer does not exist - create it
                     Document.Layers.Add(sLayer)
-                Else
-                    Document.ActiveLayer = Layer
+                    Layer = Document.Layers.FindName(sLayer)
                 End If
+                Document.ActiveLayer = Layer
             End If
         End If
 
@@ -305,7 +304,8 @@ Public Class Blocks
         For Each kv As KeyValuePair(Of String, String) In Attributes
             intoBlockInsert.SetAttribValue(kv.Key, kv.Value)
         Next
-        ' AddInsert does not add the wrapper block to Document.Blocks.
+        ' AddInsert does not add the wrapper block to Document.Blocks, so it is added here.
+        Document.Blocks.AddItem(ToBlock)
         Return AddInsert(Document, ToBlock, InsertionPoint)
 
     End Function
@@ -332,9 +332,9 @@ Public Class Blocks
             If Layer Is Nothing Then
                 ' Layer does not exist - create it
                 Document.Layers.Add(sLayer)
-            Else
-                Document.ActiveLayer = Layer
+                Layer = Document.Layers.FindName(sLayer)
             End If
+            Document.ActiveLayer = Layer
         End If
 
         vdText = New vdFigures.vdText
@@ -417,9 +417,9 @@ Public Class Blocks
                 If Layer Is Nothing Then
                     ' Layer does not exist - create it
                     Document.Layers.Add(sLayer)
-                Else
-                    Document.ActiveLayer = Layer
+                    Layer = Document.Layers.FindName(sLayer)
                 End If
+                Document.ActiveLayer = Layer
             End If
         End If
 
@@ -466,9 +466,9 @@ Public Class Blocks
                 If Layer Is Nothing Then
                     ' Layer does not exist - create it
                     Document.Layers.Add(sLayer)
-                Else
-                    Document.ActiveLayer = Layer
+                    Layer = Document.Layers.FindName(sLayer)
                 End If
+                Document.ActiveLayer = Layer
             End If
         End If
         Return AddPlineToBlock(Document, Block, PenColor, Flag, PenWidth, PolylinePoints)
@@ -833,6 +833,7 @@ Public Class Blocks
         ' ZoomExtents has to run before the box is moved into view space, because World2ViewMatrix
         ' is read after the zoom; the box itself was measured in world coordinates before zooming.
         TempDoc.ActiveLayOut.RenderToGraphics(Graphic, BoundingBox, Image.Width, Image.Height)
+        Graphic.Dispose()
 
         Return Image
     End Function
@@ -1218,7 +1219,8 @@ Public Class Blocks
                 ' An empty style name leaves the text with the style it was given when it was
                 ' created.
                 If aColumnTextStyles(ncolumn) <> "" Then
-                    Text.Style.Name = aColumnTextStyles(ncolumn)
+                    Dim TextStyle = Doc.TextStyles.FindName(aColumnTextStyles(ncolumn))
+                    If TextStyle IsNot Nothing Then Text.Style = TextStyle
                 End If
             Next ncolumn
         Next nrow
