@@ -173,7 +173,7 @@ Public Class BowlBuilder
         Dim polylines2 As List(Of vdPolyline) = polylines.Select(
             Function(i) i.ToVdPolyline(document, Color, VdConstLineWeight.VdLnWt000, VelmeMex.Geometry.Polyline.ClosedFlagArgument.Closed, Color, False, "", Nothing)).ToList
 
-        mFigures.AddRange(polylines2)
+        If ClosedTop Then mFigures.AddRange(polylines2)
 
         Return mFigures
 
