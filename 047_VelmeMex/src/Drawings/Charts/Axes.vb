@@ -91,6 +91,7 @@ Namespace Drawings.Charts
          Me.nNrOfYAxisIndicators = nNrOfYAxisIndicators
          Me.sYAxisValuesNumberFormat = sYAxisValuesNumberFormat
          _XAxisNumbersAngle = nXAxisNumbersAngle
+         Me.limitPolyline = limitPolyline
 
       End Sub
 
@@ -202,7 +203,7 @@ Namespace Drawings.Charts
          ' Add X labels.
          Dim pt As New Point(_Width / 2.0, Me.FiguresGroup.GetBoundingBox(True).Bottom - _TextPadding)
          Dim txt As VectorDraw.Professional.vdFigures.vdText = Document.CreateText(True, XAxisLabel, pt.TogPoint(), _AxesLabelsTextHeight, CSng(PenWidth), _PenColor,
-                              Constants.HorJustify.Middle, Constants.VerJustify.Baseline, "0", 0.0)
+                              Constants.HorJustify.Middle, Constants.VerJustify.Top, "0", 0.0)
          Me.FiguresGroup.AddFigure(txt)
 
          ' Add Y labels.
