@@ -4,7 +4,7 @@ Namespace Drawings.Charts
 
    ''' <summary>
    ''' Subclasses must set _Legend, since Draw and AllFigures use it without a check. _Axes is
-   ''' checked in Draw but not in AllFigures.
+   ''' checked in both.
    ''' </summary>
    Public MustInherit Class Chart
 
@@ -94,7 +94,7 @@ Namespace Drawings.Charts
          Get
             Dim Figures As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Figures.AddRange(_Legend.FiguresGroup.FigureObjects)
-            Figures.AddRange(_Axes.FiguresGroup.FigureObjects)
+            If _Axes IsNot Nothing Then Figures.AddRange(_Axes.FiguresGroup.FigureObjects)
             For Each elem As Element In _Elements
                Figures.AddRange(elem.FiguresGroup.FigureObjects)
             Next
