@@ -86,11 +86,20 @@ Namespace Drawings.Charts
                 End If
             Next
         End Sub
+        Private ReadOnly Property ShownElementCount As Integer
+            Get
+                Dim Res As Integer = 0
+                For Each Element As Element In _Chart.Elements
+                    If Element.ShowInLegend Then Res += 1
+                Next
+                Return Res
+            End Get
+        End Property
         Public ReadOnly Property PrecalculatedHeight As Double
             Get
-                ' Counts every element, shown in the legend or not. With 3 elements, text height
+                ' Counts only the elements shown in the legend. With 3 shown elements, text height
                 ' 10 and padding 7 this gives 3 * 17 + 7 = 58.
-                Return _Chart.Elements.Count * (_TextHeight + _Padding) + _Padding
+                Return ShownElementCount * (_TextHeight + _Padding) + _Padding
             End Get
         End Property
         Public ReadOnly Property PrecalculatedWidth(Document As VectorDraw.Professional.vdObjects.vdDocument) As Double
@@ -130,8 +139,8 @@ Namespace Drawings.Charts
         Public Overrides Sub Draw(Document As Document)
             ' Clears earlier output so that drawing again does not duplicate the legend.
             FiguresGroup.ClearFigures(True)
-            ' With no elements nothing is drawn, not even the border.
-            If _Chart.Elements.Count = 0 Then Exit Sub
+            ' With no elements shown in the legend nothing is drawn, not even the border.
+            If ShownElementCount = 0 Then Exit Sub
             Dim ChartWidth As Double = Document.GetBoundingBox.Width
             Dim ChartHeight As Double = Document.GetBoundingBox.Height
             ' The axes size replaces the document extents when axes exist.
@@ -166,7 +175,7 @@ Namespace Drawings.Charts
                     ' Sits as far below the chart as OutsideTop_RightAlignment sits above it.
                     LegendLocation = New Point(ChartWidth - LegendBox.Width, -LegendBox.Height - _Margin - 10)
                 Case Placements.OutsideRight_TopAlignment
-                    LegendLocation = New Point(ChartWidth + _Margin, ChartHeight)
+                    LegendLocation = New Point(ChartWidth + _Margin, ChartHeight - LegendBox.Height)
             End Select
             ' The legend was built at the origin, so this translation alone positions it.
             Matrix.TranslateMatrix(LegendLocation.TogPoint)
