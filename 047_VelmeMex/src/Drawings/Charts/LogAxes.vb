@@ -242,7 +242,7 @@ Namespace Drawings.Charts
                         End Select
                     End If
                 Next
-                nXCur *= _XLogBase
+                nXCur = 10 ^ (nXCurIntLog + 1)
             Loop
 
             Dim nYCur As Double = _YMin
@@ -286,7 +286,7 @@ Namespace Drawings.Charts
                         End Select
                     End If
                 Next
-                nYCur *= _YLogBase
+                nYCur = 10 ^ (nYCurIntLog + 1)
             Loop
 
             ' Removing and re-adding a darker line puts it after the light lines in the model's
