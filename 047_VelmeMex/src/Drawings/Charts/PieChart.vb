@@ -28,7 +28,11 @@ Namespace Drawings.Charts
             Dim cColor As System.Drawing.Color = cPenColor
             If lGetFirstUnusedColor Then cColor = GetFirstUnusedColor()
             Dim Slice As New Slice(Me, Label, Value, cColor)
-            If lGetFirstUnusedColor Then Slice.FillColor = cColor
+            If lGetFirstUnusedColor Then
+                Slice.FillColor = cColor
+            ElseIf Not FillColor = Nothing Then
+                Slice.FillColor = FillColor
+            End If
             _Elements.Add(Slice)
         End Sub
 
