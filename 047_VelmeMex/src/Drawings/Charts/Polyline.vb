@@ -37,7 +37,7 @@ Namespace Drawings.Charts
             _FillPattern = FillPattern
             _FillColor = FillColor
             _AlphaBlending = AlphaBlending
-            If _FillPattern <> FillPatterns.None Then _DataPolyline.IsClosed = True
+            If _FillPattern <> FillPatterns.None Then _DataPolyline.IsClosed = True : _PolylineOnChart.IsClosed = True
         End Sub
 
 
@@ -59,7 +59,7 @@ Namespace Drawings.Charts
             _FillPattern = FillPattern
             _FillColor = FillColor
             _AlphaBlending = AlphaBlending
-            If _FillPattern <> FillPatterns.None Then _DataPolyline.IsClosed = True
+            If _FillPattern <> FillPatterns.None Then _DataPolyline.IsClosed = True : _PolylineOnChart.IsClosed = True
         End Sub
 
         Public Overrides Sub Draw(ByVal Document As Document)
@@ -71,6 +71,7 @@ Namespace Drawings.Charts
             Fig1.PenColor.SystemColor = _PenColor
             Fig1.LineType = Document.vdDoc.LineTypes.FindName(_LineType.ToString)
             Fig1.LineTypeScale = Me.LineTypeScale * 5
+            If _PolylineOnChart.IsClosed Then Fig1.Flag = VectorDraw.Professional.Constants.VdConstPlineFlag.PlFlagCLOSE
             If Not _FillPattern = FillPatterns.None Then
                 Select Case _FillPattern
                     Case FillPatterns.Solid
