@@ -432,11 +432,8 @@ Public Class PsychrometricAxes : Inherits Axes
 
         Dim step1 As Double = (_YMax - _YMin) / NrOfYAxisIndicators
 
-        ' A fractional step becomes CInt(step) + 1, and CInt rounds to nearest with ties to even:
-        ' range 0–25 in 10 steps gives 2.5 → 3, labels 0 to 30.
-        If CInt((_YMax - _YMin) / NrOfYAxisIndicators) <> ((_YMax - _YMin) / NrOfYAxisIndicators) Then
-            step1 = CInt(((_YMax - _YMin) / NrOfYAxisIndicators)) + 1
-        End If
+        ' A fractional step is kept as it is, so the last label equals YMax:
+        ' range 0–25 in 10 steps gives 2.5, labels 0 to 25.
 
         For j As Integer = 0 To NrOfYAxisIndicators
             Dim ii As Double = _YMin + step1 * j
