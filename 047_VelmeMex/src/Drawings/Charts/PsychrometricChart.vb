@@ -128,6 +128,11 @@ Namespace Drawings.Charts
             locpts.Add(New Point(20.56, 4.45))
             AddPolyline(New Geometry.Polyline(locpts, False), "", Color.Red, Constants.LineTypes.SOLID, 0, Element.FillPatterns.Solid, Color.Red, 30)
         End Sub
+        Private Shared Function DrawRank(e As Element) As Integer
+            If e.GetType Is GetType(Polyline) Then Return 0
+            If e.GetType Is GetType(Mark) Then Return 1
+            Return 2
+        End Function
         Public Overloads Overrides Sub Draw(Document As Document, Optional InsertionPoint As Point = Nothing)
             _Document = Document
             ' Clears earlier output so that redrawing does not duplicate figures.
@@ -139,7 +144,7 @@ Namespace Drawings.Charts
                                If x.GetType Is y.GetType Then Return 0
                                If x.GetType Is GetType(Mark) AndAlso y.GetType Is GetType(Polyline) Then Return 1
                                If x.GetType Is GetType(Polyline) AndAlso y.GetType Is GetType(Mark) Then Return -1
-                               Return -1
+                               Return DrawRank(x).CompareTo(DrawRank(y))
                            End Function)
             For Each Element As Element In _Elements
                 Element.Draw(Document)
