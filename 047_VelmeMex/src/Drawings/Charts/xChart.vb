@@ -102,8 +102,8 @@ Namespace Drawings.Charts
         Public ReadOnly Property AllFigures As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
             Get
                 Dim R As List(Of VectorDraw.Professional.vdPrimaries.vdFigure) = New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
-                R.AddRange(_Legend.FiguresGroup(True))
-                R.AddRange(_Axes.FiguresGroup(True))
+                If _Legend IsNot Nothing Then R.AddRange(_Legend.FiguresGroup(True))
+                If _Axes IsNot Nothing Then R.AddRange(_Axes.FiguresGroup(True))
                 For Each E In _Elements
                     R.AddRange(E.FiguresGroup(True))
                 Next
