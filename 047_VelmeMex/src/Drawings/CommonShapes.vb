@@ -221,7 +221,7 @@ Public Class CommonShapes
         ' add vertexes to the created polyface
         polyline.Vertexes.ToList.ForEach(Sub(v As Vertex) polyface.VertexList.Add(DirectCast(v, Point).TogPoint))
 
-        Dim polyline2 As Polyline = (New Box({polyline})).ToPolyline.WithZ(polyline.Z + height)
+        Dim polyline2 As Polyline = New Polyline(polyline).WithZ(polyline.Z + height)
 
         polyline2.Vertexes.ToList.ForEach(Sub(v As Vertex) polyface.VertexList.Add(DirectCast(v, Point).TogPoint))
 
