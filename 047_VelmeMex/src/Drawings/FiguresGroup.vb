@@ -25,7 +25,7 @@ Public Class FiguresGroup
   ''' <returns></returns>
   Public ReadOnly Property HasConsecutiveFigures As Boolean
     Get
-      If _Figures.Count > 0 Then
+      If _Figures.Count > 0 AndAlso Document IsNot Nothing Then
         Return Document.Entities(StartIndex) Is _Figures(0) AndAlso Document.Entities(EndIndex) Is _Figures(_Figures.Count - 1)
       End If
       Return False
@@ -61,7 +61,7 @@ Public Class FiguresGroup
 
     If Document Is Nothing AndAlso Not Doc._groups.ContainsKey(Element) Then
       _Document = Doc
-      _vdGroup = New vdGroup(Document.vdDoc, New Guid().ToString)
+      _vdGroup = New vdGroup(Document.vdDoc, Guid.NewGuid().ToString)
       StartIndex = Doc.Entities.Count
       For Each fig In Me(False)
         _vdGroup.AddItem(fig)
@@ -89,7 +89,7 @@ Public Class FiguresGroup
     Dim start As Integer = System.Math.Min(startAt, doc.Entities.Count)
     If Document Is Nothing AndAlso Not doc._groups.ContainsKey(Element) Then
       _Document = doc
-      _vdGroup = New vdGroup(doc.vdDoc, New Guid().ToString)
+      _vdGroup = New vdGroup(doc.vdDoc, Guid.NewGuid().ToString)
       StartIndex = start
       For Each fig In Me(False)
         _vdGroup.AddItem(fig)
@@ -200,7 +200,7 @@ Public Class FiguresGroup
     Dim ret As Boolean = RemoveFigure(f)
     For Each gr In SubGroups
       If ret Then Exit For
-      ret = ret Or gr.RemoveFigure(f)
+      ret = ret Or gr.RemoveFigureRecursive(f)
     Next
     Return ret
   End Function
@@ -268,7 +268,7 @@ Public Class FiguresGroup
     Return _SubGroups.Remove(Group.Element)
   End Function
   Public Function RemoveGroupRecursive(GroupElement As Object) As Boolean
-    Dim ret As Boolean = False
+    Dim ret As Boolean = RemoveSubGroup(GroupElement)
     For Each g In SubGroupsRecursive
       ret = ret Or g.RemoveSubGroup(GroupElement)
     Next
