@@ -29,6 +29,7 @@ Public Class General
 
         Next
 
+        dComp.Dispose()
         Return rval
 
     End Function
@@ -70,6 +71,7 @@ Public Class General
 
         Next
 
+        dComp.Dispose()
         Return rval
 
     End Function
@@ -666,7 +668,10 @@ Public Class General
 
         a1 = p1.GetAngle(p3)
         a2 = p1.GetAngle(p2)
-        a3 = (a2 + a1) / 2
+        a3 = a1 - a2
+        If a3 > Math.PI Then a3 -= 2 * Math.PI
+        If a3 < -Math.PI Then a3 += 2 * Math.PI
+        a3 = a2 + a3 / 2
         da = a3 - a2
         d2 = System.Math.Sin(da)
 
