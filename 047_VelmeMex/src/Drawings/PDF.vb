@@ -11,7 +11,9 @@ Namespace Drawings
         Public Shared Function DwgResourceToPdf(assembly As Assembly, ByVal resourceName As String) As Byte()
             Dim stream As Stream = assembly.GetManifestResourceStream(resourceName)
             Dim vdcmp As New vdDocumentComponent()
-            Dim result = ConversionUtilities.LoadFromStream(vdcmp.Document, stream, ".dwg")
+            Using stream
+                Dim result = ConversionUtilities.LoadFromStream(vdcmp.Document, stream, ".dwg")
+            End Using
             ' GetTempFileName creates an empty file, so the base file is deleted as well as the
             ' PDF.
             Dim tempBase As String = System.IO.Path.GetTempFileName()
