@@ -133,7 +133,11 @@ Namespace Drawings
 
                 Dim fname = node.SketchParameters.FloorNameGetter(node.Value)
                 box_left_x = GetBoxLeftFromFloor(ftops, fname)
-                ' A group never starts left of the rightmost box already on the parent's floor.
+                For Each c In kids
+                    box_left_x = System.Math.Max(box_left_x, GetBoxLeftFromFloor(ftops, c.SketchParameters.FloorNameGetter(c.Value)))
+                Next
+                ' A group never starts left of the rightmost box already on the parent's floor or
+                ' on any of its children's floors.
                 tl.X = System.Math.Max(box_left_x, tl.X)
 
                 ' This Y only seeds the boxes before tiling. Each kid's Y is replaced by its own
