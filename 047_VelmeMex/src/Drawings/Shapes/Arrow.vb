@@ -42,7 +42,7 @@ Public Class Arrow
         Dim bodyLine As Line = New Line(Me.FromPoint, Me.ToPoint)
         ' The body stops at the tip's base so it does not show through the tip. For example, tip 2
         ' and width 0.8 end the body 2 * cos(asin(0.2)) = 1.96 short.
-        If Me.TipType <> ArrowTipType.LineArrow Then
+        If Me.TipType <> ArrowTipType.LineArrow AndAlso Me.TipType <> ArrowTipType.TwoLines Then
             Dim base As Double = System.Math.Asin(TipWidth / 2 / TipLength)
             Dim lengthTo As Double = System.Math.Cos(base) * Me.TipLength
             bodyLine.ToPoint = Me.ToPoint.PolarTowards(Me.FromPoint, lengthTo)
