@@ -126,8 +126,8 @@ Namespace Drawings
             ElseIf Parent IsNot Nothing Then
                 figures.Add(GetConnectorLine().ToVdline(document))
             End If
-            'add the group bracket if the connector lines are diagonal and we have multiple children
-            If SketchParameters.ConnectorLinesType = ConnectorLinesType.Diagonal AndAlso Me.Children.Count > 1 Then
+            'add the group bracket if the connector lines are straight and we have multiple children
+            If SketchParameters.ConnectorLinesType = ConnectorLinesType.Straight AndAlso Me.Children.Count > 1 Then
                 figures.AddRange(GetChildrenGroupBracket().Select(Function(l) l.ToVdline(document)))
             End If
             'lines that run up to the centre are joined by the same bracket
