@@ -122,11 +122,11 @@ Public Class TreeNodeSketchBlockView(Of T)
     ''' Calculates horizontal length required to draw this nodeseeks total horizontal distance needed to draw the area devoted to this node
     ''' </summary>
     Public Function GetAreaWidth() As Double
-        ' A leaf or single-child node takes one box plus clearance on both sides. Other nodes take
+        ' A leaf takes one box plus clearance on both sides. Other nodes take
         ' the sum of their children's widths. Example: NodeBoxWidth 20 and clearance 5 give 30 per
         ' leaf, and a node with three leaf children gets 90.
         Dim xx As String = Me.Text
-        If Children.Count < 2 Then
+        If Children.Count = 0 Then
             Return SketchParameters.NodeBoxWidth + SketchParameters.HorizontalClearance * 2
         Else
             Return Children.Cast(Of TreeNodeSketchBlockView(Of T)).Sum(Function(c) c.GetAreaWidth())
