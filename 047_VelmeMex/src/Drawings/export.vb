@@ -24,27 +24,31 @@ Public Class Export
     Dim objSS As VectorDraw.Professional.vdCollections.vdSelection = Document.Selections.FindName("VDRAW_PREVIOUS_SELSET")
     Dim objFullBox As Box = objSS.GetBoundingBox
     Dim bmp As Image = New Bitmap(Width, Height)
-    Dim g As Graphics = Graphics.FromImage(bmp)
+    Using g As Graphics = Graphics.FromImage(bmp)
 
-    If ZoomExtends = True Then Document.ZoomExtents()
-    objFullBox.TransformBy(Document.ActiveLayOut.World2ViewMatrix)
+      If ZoomExtends = True Then Document.ZoomExtents()
+      objFullBox.TransformBy(Document.ActiveLayOut.World2ViewMatrix)
 
 
-    Document.ActiveLayOut.RenderToGraphics(g, objFullBox, bmp.Width, bmp.Height)
+      Document.ActiveLayOut.RenderToGraphics(g, objFullBox, bmp.Width, bmp.Height)
+    End Using
 
     Return bmp
 
 
   End Function
   Public Shared Function DocToImage(Document As VectorDraw.Professional.vdObjects.vdDocument, Width As Integer, Height As Integer, BoxPoint1 As VelmeMex.Geometry.Point, BoxPoint2 As VelmeMex.Geometry.Point) As Image
+    Dim bmp As Image = Nothing
     Try
-      Dim bmp As Image = New Bitmap(Width, Height)
-      Dim g As Graphics = Graphics.FromImage(bmp)
-      Dim box As New VectorDraw.Geometry.Box(BoxPoint1.TogPoint, BoxPoint2.TogPoint)
-      Document.ActiveLayOut.RenderToGraphics(g, box, bmp.Width, bmp.Height)
+      bmp = New Bitmap(Width, Height)
+      Using g As Graphics = Graphics.FromImage(bmp)
+        Dim box As New VectorDraw.Geometry.Box(BoxPoint1.TogPoint, BoxPoint2.TogPoint)
+        Document.ActiveLayOut.RenderToGraphics(g, box, bmp.Width, bmp.Height)
+      End Using
       Return bmp
     Catch ex As Exception
-
+      System.Diagnostics.Trace.TraceError(ex.ToString())
+      If bmp IsNot Nothing Then bmp.Dispose()
     End Try
 
     Return Nothing
