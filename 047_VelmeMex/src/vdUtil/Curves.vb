@@ -386,7 +386,7 @@ Public Class Curves
             If aProp(5).ToString <> "" Then
                 Dim OP1 As gPoint = aPuntosCurva_screen.Item(0)
                 Dim InsP As gPoint = OP1.Polar(System.Math.PI + nAngle2, 2)
-                vdText = Documents.AddTextToDocument(vdDocument, aProp(5).ToString, InsP, 2.5, 1, aProp(1), VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorLeft, _
+                vdText = Documents.AddTextToDocument(vdDocument, aProp(5).ToString, InsP, 2.5, 1, aProp(1), VectorDraw.Professional.Constants.VdConstHorJust.VdTextHorRight, _
                                                      CType(100, VectorDraw.Professional.Constants.VdConstVerJust))
                 vdText.Rotation = nAngle2
             End If
