@@ -90,8 +90,9 @@ Public Class Figures
         Dim memoryStream = New IO.MemoryStream()
         ' resourceName must match a manifest resource name exactly. An unknown name gives Nothing,
         ' and CopyTo then throws.
-        Dim ResourceStream As IO.Stream = assembly.GetManifestResourceStream(resourceName)
-        ResourceStream.CopyTo(memoryStream)
+        Using ResourceStream As IO.Stream = assembly.GetManifestResourceStream(resourceName)
+            ResourceStream.CopyTo(memoryStream)
+        End Using
         Return GetFigures(memoryStream.ToArray())
     End Function
 
