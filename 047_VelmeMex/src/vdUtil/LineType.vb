@@ -9,16 +9,23 @@ Imports VectorDraw.Professional.vdObjects
 Namespace vdUtil
 Public Class LineType
     ''' <summary>
-    ''' Renders through a temporary file. Image.FromFile keeps that file open until the returned
-    ''' image is disposed.
+    ''' Renders through a temporary file. The image is copied into memory and the temporary
+    ''' files are deleted before returning.
     ''' </summary>
     Public Shared Function Preview(ByVal color As Color, lineType As String, lineTypeScale As Double) As Image
         Dim vdc As vdDocumentComponent = New vdDocumentComponent()
         AddPreview(vdc.Document, color, lineType, lineTypeScale)
-        Dim x As String = Path.GetTempFileName().Replace(".tmp", ".png")
-        Dim ok As Boolean = vdc.Document.SaveAs(x)
+        Dim t As String = Path.GetTempFileName()
+        Dim x As String = t.Replace(".tmp", ".png")
         vdc.Document.ImageSaveSize = 20
-        Dim i As Image = Image.FromFile(x)
+        Dim ok As Boolean = vdc.Document.SaveAs(x)
+        Dim i As Image
+        Using img As Image = Image.FromFile(x)
+            i = New Bitmap(img)
+        End Using
+        File.Delete(x)
+        File.Delete(t)
+        vdc.Dispose()
         Return i
     End Function
     Public Shared Sub AddPreview(document As vdDocument, color As Color, lineType As String, lineTypeScale As Double)
