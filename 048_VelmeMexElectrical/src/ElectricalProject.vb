@@ -795,6 +795,7 @@ Public Class ElectricalProject
 
 
                 'MpptS
+                Dim dcPanelCablesAdded As Boolean = False
                 For Each node In inverter.SubNodes
                     ' The exact type is compared, so nodes of a type derived from MPPT are not
                     ' searched.
@@ -808,11 +809,14 @@ Public Class ElectricalProject
                         Next
 
                         'Add PVArrayBoxes Materials and PVSTrings Cables
-                        For Each panel In inverter.GetInternalDCPanel
-                            For Each c In panel.MainBusbar.GetCircuitsRecursive
-                                result.AddRange(c.Cable.GetEstimateOfQuantitiesItem)
+                        If Not dcPanelCablesAdded Then
+                            dcPanelCablesAdded = True
+                            For Each panel In inverter.GetInternalDCPanel
+                                For Each c In panel.MainBusbar.GetCircuitsRecursive
+                                    result.AddRange(c.Cable.GetEstimateOfQuantitiesItem)
+                                Next
                             Next
-                        Next
+                        End If
                     End If
                 Next
 
@@ -1370,6 +1374,9 @@ Public Class ElectricalProject
                 ' The three values are matched as text, exactly as stored in the two library
                 ' files.
                 Dim replacement As XmlNode = newLib.SelectSingleNode("//*[CableType=""" & cableType & """ and Poles=""" & poles & """ and mm2=""" & mm2 & """ ]")
+                If replacement Is Nothing Then
+                    Continue For
+                End If
                 Dim replacementGuid As String = replacement.SelectSingleNode("./guid").InnerText
                 cableGuidNode.InnerText = replacementGuid
             End If
