@@ -34,7 +34,7 @@ Namespace Elements
             Get
                 ' CInt rounds to whole volts using banker's rounding, so a model rated 51.2 V
                 ' reports 51 and one rated 48.5 V reports 48.
-                Return CInt(Model?.RatedVoltage)
+                Return CInt(If(Model?.RatedVoltage, 0))
             End Get
         End Property
 
