@@ -129,12 +129,12 @@ Public Class BusBar
         If Phases = 1 Then st = String.Format("1~{0:N1}", _ES.LowVoltageULN / ratio)
         If Phases = 3 Then
           ' Without a transformer ratio, three-phase shows the line-to-line voltage. With a ratio,
-          ' it shows ULN / ratio. Example: ULN 230 with ratio 2 on one phase gives "1~115.0V
+          ' it shows ULL / ratio. Example: ULN 230 with ratio 2 on one phase gives "1~115.0V
           ' 50Hz".
           If ratio = 1 Then
             st = String.Format("3~{0:N0}", _ES.LowVoltageULL)
           Else
-            st = String.Format("3~{0:N0}", _ES.LowVoltageULN / ratio)
+            st = String.Format("3~{0:N0}", _ES.LowVoltageULL / ratio)
           End If
 
         End If
@@ -332,11 +332,11 @@ Public Class BusBar
 
   Public Overrides ReadOnly Property Power As Double
     Get
-      ' Besides the children's power, the kVA of each panel extra source whose exact type is
-      ' MVGenerator is added.
+      ' Besides the children's power, on the main bus bar only, the kVA of each panel extra
+      ' source whose exact type is MVGenerator is added.
       Dim totalPower As Double = BusBarElements.Sum(Function(e As BusbarElement) e.Power)
       For Each tx In Me.Pinakas.ExtraSources
-        If tx.GetType Is GetType(MVGenerator) = True Then totalPower += tx.kVA
+        If IsMainBusBar AndAlso tx.GetType Is GetType(MVGenerator) = True Then totalPower += tx.kVA
       Next
       Return totalPower
     End Get
