@@ -113,9 +113,9 @@ Namespace Elements
                     End If
                 End If
                 ' The chain must reach a main busbar or a coupler. If it ends first, p becomes
-                ' Nothing and the loop condition throws.
+                ' Nothing and Nothing is returned.
                 p = ParentBusBar
-                While Not (p.IsMainBusBar Or p.IsCoupler)
+                While p IsNot Nothing AndAlso Not (p.IsMainBusBar Or p.IsCoupler)
                     p = p.ParentBusBar
                 End While
                 Return p
@@ -207,7 +207,7 @@ Namespace Elements
                 End If
                 ' The first-element test comes before the Contains test. Together they ensure
                 ' IndexOf(Me) - 1 is at least 0 on the last line.
-                If ParentBusBar.BusBarElements(0).Equals(Me) Then
+                If ParentBusBar.BusBarElements.Count = 0 OrElse ParentBusBar.BusBarElements(0).Equals(Me) Then
                     Return Nothing
                 End If
                 If Not ParentBusBar.BusBarElements.Contains(Me) Then
@@ -232,7 +232,7 @@ Namespace Elements
                     End If
                 Else
                     ' The last element, or an empty list, has no next element.
-                    If ParentBusBar.BusBarElements.LastItem Is Nothing OrElse ParentBusBar.BusBarElements.LastItem.Equals(Me) Then
+                    If ParentBusBar.BusBarElements.LastItem Is Nothing OrElse ParentBusBar.BusBarElements.LastItem.Equals(Me) OrElse Not ParentBusBar.BusBarElements.Contains(Me) Then
                         Return Nothing
                     End If
                     Return ParentBusBar.BusBarElements(ParentBusBar.BusBarElements.IndexOf(Me) + 1)
