@@ -1349,9 +1349,10 @@ Namespace Elements
                 ' Only the phase and PE lengths are copied from the incomer, so neutral and motor
                 ' lengths stay 0 here and the quantity is not counted twice.
                 If CircuitIsFeederAndLoadIsSubPanel Then
+                    Dim IncomerForm As String = CType(Circuit.Load.SubNode, Pinakas).IncomerCable.Form
                     LibCable_Length = CType(Circuit.Load.SubNode, Pinakas).IncomerCable.LibCable_Length
                     LibCablePE_Length = CType(Circuit.Load.SubNode, Pinakas).IncomerCable.LibCablePE_Length
-                    Return CType(Circuit.Load.SubNode, Pinakas).IncomerCable.Form
+                    Return IncomerForm
                 Else
 
                     Select Case Circuit.Pinakas.NodeVoltageType
@@ -1485,7 +1486,7 @@ Namespace Elements
             Dim Ct As Double = 1
             Dim fTheta As Double = Grouping.fTheta
             Dim fH As Double = Grouping.fH
-            Dim Ir As Double = Me.Ir
+            Dim Ir As Double = NoOfParallel * GetIr_per_cable(MylibCable)
             Dim MaxTemp As Double = Grouping.CableType.MaxTemperature
             If Ir > 0 Then
                 Ct = (230 + MaxTemp - ((fTheta * fH) ^ 2 - (Ib / Ir) ^ 2) * (MaxTemp - 30)) / (230 + MaxTemp)
