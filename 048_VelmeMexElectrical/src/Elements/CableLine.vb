@@ -161,11 +161,11 @@ Public Class CableLine
 
             Dim sym As eSymbol
 
-            ' Scans every element of the building, not only this floor, and matches by plan
+            ' Scans the symbols of this floor only, and matches by plan
             ' position alone within 0.001.
             For Each el As Element In Me.Floor.Building.Elements
                 sym = TryCast(el, eSymbol)
-                If sym Is Nothing Then Continue For
+                If sym Is Nothing OrElse sym.Floor IsNot Me.Floor Then Continue For
 
                 For Each ap As aPoint In sym.AnchorPoints
                     ' Each symbol is added once, for the first of its anchor points that meets
