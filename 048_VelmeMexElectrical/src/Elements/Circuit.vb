@@ -869,7 +869,7 @@ Public Class Circuit : Inherits BusbarElement : Implements IHasResources
     Private _IbUnit As Integer = 4101
     Private _IzSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "Iz", "N1", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", SchemaInfo.PropType.Calculated, False, "")
     Private _IzUnit As Integer = 4101
-    Private _IrSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "Iz", "N1", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", SchemaInfo.PropType.Calculated, False, "")
+    Private _IrSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "Ir", "N1", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", SchemaInfo.PropType.Calculated, False, "")
     Private _IrUnit As Integer = 4101
     Private _InSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "In", "N1", Decimal.MinValue, Decimal.MaxValue, 1D, "", "", False, "", SchemaInfo.PropType.Calculated, False, "")
     Private _InUnit As Integer = 4101
