@@ -190,7 +190,7 @@ Partial Public Class GroupingBS7671
                     InstallationMethodItemName = InstallationMethodItemName & GetString("InstallationMethodDescription56") & vbNewLine &
                                              GetString("ReferenceMethod") & " : B"
                 Case 57
-                    InstallationMethodItemName = InstallationMethodItemName & GetString("InstallationMethodDescription56") & vbNewLine &
+                    InstallationMethodItemName = InstallationMethodItemName & GetString("InstallationMethodDescription57") & vbNewLine &
                                              GetString("ReferenceMethod") & " : C"
                 Case 58
                     InstallationMethodItemName = InstallationMethodItemName & GetString("InstallationMethodDescription58") & vbNewLine &
