@@ -911,7 +911,7 @@ Namespace Elements
                     table(3, 2) = 181
                     table(3, 3) = 210
                     table(3, 4) = 234
-                    table(3, 5) = 226
+                    table(3, 5) = 266
                     table(3, 6) = 312
                     table(3, 7) = 358
                     table(3, 8) = 413
