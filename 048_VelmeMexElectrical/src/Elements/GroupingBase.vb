@@ -104,7 +104,8 @@ Namespace Elements
          ' must be resolved first because libCable is looked up inside it. The flag stays True
          ' throughout so the setters' HandleChange calls can be told apart from user edits.
          _lPreventAutoChanges = True
-         CableType = Cables.SharedLib().GetCableType(CableTypeGUID)
+         Dim loadedCableType = Cables.SharedLib().GetCableType(CableTypeGUID)
+         If loadedCableType IsNot Nothing Then CableType = loadedCableType Else _libCableType = Nothing
          If CableType IsNot Nothing Then libCable = CableType.GetCable(libCableGUID)
          ' With no neutral stored, the neutral takes the PEN conductor's GUID.
          If _libCableNeutralGUID.Value = "" Then _libCableNeutralGUID.Value = libCablePENGUID.ToString
