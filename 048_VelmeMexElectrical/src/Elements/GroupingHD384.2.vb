@@ -195,6 +195,7 @@ Namespace Elements
             NewGrouping.SoilConduitCableClearance = Source.SoilConduitCableClearance
             NewGrouping.SoilPlainCableClearance = Source.SoilPlainCableClearance
             NewGrouping.AirSingleCoreCableArrangment = Source.AirSingleCoreCableArrangment
+            NewGrouping._lPreventAutoChanges = False
             Return NewGrouping
         End Function
 
