@@ -769,6 +769,11 @@ Namespace Elements
                 End If
             End If
 
+            G._lPreventAutoChanges = False
+
+            '     Restrict Parameters
+            G.UpdateRestrictions("")
+
             Return G
         End Function
 
