@@ -1377,7 +1377,7 @@ Partial Public Class GroupingIEC60364
                         Res += GetString("InstallationMethodDescription35_3") & vbNewLine & GetString("ReferenceMethod") & " : E"
                     End If
                 Case 36
-                    Res += GetString("InstallationMethodDescription36") & vbNewLine & GetString("ReferenceMethod") & " : B1"
+                    Res += GetString("InstallationMethodDescription36") & vbNewLine & GetString("ReferenceMethod") & " : G"
                 ' Items 40 to 47 and 54 depend on VoidHeight, which is why IsVoidheightRequired
                 ' lists exactly these. H1_5_to_5 reports B2, and every other value reports B1. The
                 ' range text differs by item: 40, 45 and 47 use a 5·De bound, 47 allows up to
