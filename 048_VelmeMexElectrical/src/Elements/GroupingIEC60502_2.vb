@@ -12,8 +12,8 @@ Namespace Elements
         Public Sub New()
             _lPreventAutoChanges = True
             InitializeProperties()
-            UpdateRestrictions("")
             _lPreventAutoChanges = False
+            UpdateRestrictions("")
         End Sub
 
         ''' <summary>
@@ -443,7 +443,7 @@ Namespace Elements
                 Select Case PropertyName.ToLowerInvariant
                     ' These three names match here and do nothing beyond UpdateRestrictions.
                     Case "installationmethod", "singlecoreflatmethod_g", "airsinglecorecablearrangment"
-                    Case "libCablePoles"
+                    Case "cablepoles"
                         DirectCast(_Cable, Elements.Cable).CalculateCable(True, False)
                     ' A library cable change recalculates the cable only when ManuallyFlag is set.
                     ' _Cable must hold an Elements.Cable at that point, or the DirectCast fails.
@@ -911,28 +911,30 @@ Namespace Elements
         End Property
 
         ''' <summary>
-        ''' Switches on the stored integer itself. The field default 3 reads as 0.8 m, and anything
-        ''' outside 1 to 8 reads as 3.0 m.
+        ''' Switches on the same depth values as Tables B.12 and B.13. The field default 3 reads as
+        ''' 0.8 m, and any value not listed reads as 3.0 m.
         ''' </summary>
         Public ReadOnly Property DepthOfLayingValue As Double
             Get
                 Select Case _DepthOfLaying.Value
-                    Case 1
+                    Case IEC60502_2_DepthOfLaying.Value0_5
                         Return 0.5
-                    Case 2
+                    Case IEC60502_2_DepthOfLaying.Value0_6
                         Return 0.6
-                    Case 3
+                    Case IEC60502_2_DepthOfLaying.Value0_8
                         Return 0.8
-                    Case 4
-                        Return 0.9
-                    Case 5
+                    Case IEC60502_2_DepthOfLaying.Value1_0
                         Return 1.0
-                    Case 6
+                    Case IEC60502_2_DepthOfLaying.Value1_25
+                        Return 1.25
+                    Case IEC60502_2_DepthOfLaying.Value1_5
                         Return 1.5
-                    Case 7
+                    Case IEC60502_2_DepthOfLaying.Value1_75
                         Return 1.75
-                    Case 8
+                    Case IEC60502_2_DepthOfLaying.Value2_0
                         Return 2.0
+                    Case IEC60502_2_DepthOfLaying.Value2_5
+                        Return 2.5
                     Case Else
                         Return 3.0
                 End Select
