@@ -496,7 +496,7 @@ Namespace Elements
 
             'Main Figures
             '------------
-            s.Figures.AddRange(Me.Model.GetModel2DFigures(Document, Me.Building.LengthUnit, setColor, setFillColor, MyBase.AlphaBlending))
+            If Me.Model IsNot Nothing Then s.Figures.AddRange(Me.Model.GetModel2DFigures(Document, Me.Building.LengthUnit, setColor, setFillColor, MyBase.AlphaBlending))
 
             ' Transorm to place in 3D
             '--------------------------
@@ -569,7 +569,7 @@ Namespace Elements
             If selected Then color3D = Color.FromArgb(0, 255, 0)
             ' Uses the full ElementMatrix, so the figures are lifted by floor plus element
             ' elevation.
-            s.Figures.AddRange(Me.Model.GetModel3DFigures(Document, color3D, Me.Building.LengthUnit, Me.Building.ViewSettings.ViewType3D, Me.Building.ViewSettings.CylinderResolution))
+            If Me.Model IsNot Nothing Then s.Figures.AddRange(Me.Model.GetModel3DFigures(Document, color3D, Me.Building.LengthUnit, Me.Building.ViewSettings.ViewType3D, Me.Building.ViewSettings.CylinderResolution))
 
             ' Transorm to place in 3D
             '--------------------------
