@@ -81,7 +81,7 @@ Namespace Elements
                 r.Add("ITEM_NO", Me.ShortName)
                 ' Rated voltage is stored in V and shown in kV with no decimals, e.g. 20000 gives
                 ' "20kV" and 6600 gives "7kV".
-                r.Add("VOLTAGE", String.Format("{0:N0}kV", Model.GeneratorTable.RatedVoltage / 1000))
+                r.Add("VOLTAGE", If(Model IsNot Nothing, String.Format("{0:N0}kV", Model.GeneratorTable.RatedVoltage / 1000), ""))
                 r.Add("VALUE", String.Format("{0:N0} kVA", kVA))
                 Return r
             End Get
