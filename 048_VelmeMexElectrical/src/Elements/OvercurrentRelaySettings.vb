@@ -176,7 +176,7 @@ Namespace Elements
                 ' Times are forced non-increasing as current rises. t2 is corrected first so t1 is
                 ' compared with the corrected t2. E.g. t1=1, t2=1, t3=2 becomes 2, 2, 2.
                 If t2 < t3 Then _t2 = t3
-                If t1 < t2 Then _t1 = t2
+                If t1 < _t2 Then _t1 = _t2
 
                 Dim p1 As New Point(1.05 * I1, 7200)
                 Dim p2 As New Point(1.05 * I1, _t1)
@@ -253,7 +253,7 @@ Namespace Elements
                 Dim _t3 = t3
 
                 If t2 < t3 Then _t2 = t3
-                If t1 < t2 Then _t1 = t2
+                If t1 < _t2 Then _t1 = _t2
 
                 Dim p1 As New Point(0.95 * I1, 7200)
                 Dim p2 As New Point(0.95 * I1, 0.9 * _t1)
