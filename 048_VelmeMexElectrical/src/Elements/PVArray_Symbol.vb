@@ -221,7 +221,7 @@ Namespace Elements
                                             End If
                                         Next
                                     End If
-                                    If t.Count > 0 Then
+                                    If t.Count > 0 AndAlso NoOfRows > 1 Then
                                         For i = 0 To NoOfModulesPerRow - 1
                                             If t(0) = i + 1 Or t(t.Count - 1) = i + 1 Then
                                                 ModulesIdental = True
@@ -233,7 +233,7 @@ Namespace Elements
                                             End If
                                         Next
                                     End If
-                                    If r.Count > 0 Then
+                                    If r.Count > 0 AndAlso NoOfRows > 2 Then
                                         For i = 0 To NoOfModulesPerRow - 1
                                             If r(0) = i + 1 Or r(r.Count - 1) = i + 1 Then
                                                 ModulesIdental = True
@@ -261,7 +261,7 @@ Namespace Elements
                                             End If
                                         Next
                                     End If
-                                    If t.Count > 0 Then
+                                    If t.Count > 0 AndAlso NoOfRows > 1 Then
                                         For i = 0 To NoOfModulesPerRow - 1
                                             If t(0) = i + 1 Or t(t.Count - 1) = i + 1 Then
                                                 ModulesIdental = True
@@ -273,7 +273,7 @@ Namespace Elements
                                             End If
                                         Next
                                     End If
-                                    If r.Count > 0 Then
+                                    If r.Count > 0 AndAlso NoOfRows > 2 Then
                                         For i = 0 To NoOfModulesPerRow - 1
                                             If r(0) = i + 1 Or r(r.Count - 1) = i + 1 Then
                                                 ModulesIdental = True
@@ -613,7 +613,15 @@ Namespace Elements
                 PenColor = Color.Red
                 BrushColor = Color.White
             End If
-            s.Figures.AddRange(Model.GetModel2DFigures(Document, Building.LengthUnit, PenColor, ModuleColors(selected),
+            Dim module_colors = ModuleColors(selected)
+            If sketchType = Sketcher2D.SketchType.Print OrElse sketchType = Sketcher2D.SketchType.Move Then
+                For i = 0 To module_colors.GetUpperBound(0)
+                    For j = 0 To module_colors.GetUpperBound(1)
+                        module_colors(i, j) = New Quaduple(Of Color, Byte, Boolean, String)(BrushColor, Byte.MaxValue, False, "")
+                    Next
+                Next
+            End If
+            s.Figures.AddRange(Model.GetModel2DFigures(Document, Building.LengthUnit, PenColor, module_colors,
                                                        ModulePosition, XAxisAngle, NoOfRows, NoOfModulesPerRow,
                                                        Settings.PVModulesClearance))
             ' The figures are transformed before the anchors are read, so connection points are in
