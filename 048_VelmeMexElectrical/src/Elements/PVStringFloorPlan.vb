@@ -473,8 +473,8 @@ Public Class PVStringFloorPlan
             ' side of -90 and an orientation of 90 - (-90) = 180.
             Dim pvSidePolarAngle As Double = Angle - 90
             Dim pvOrientationAngleDegrees As Double = Me.Building.NorthAngleDegrees - pvSidePolarAngle
-            ' Only negative results are wrapped into range. A result of 360 or more is returned as
-            ' it stands.
+            ' Results of 360 or more are reduced into range, and negative results are wrapped.
+            If pvOrientationAngleDegrees >= 360 Then pvOrientationAngleDegrees = pvOrientationAngleDegrees Mod 360
             If pvOrientationAngleDegrees < 0 Then
                 pvOrientationAngleDegrees += 360
                 ' A slightly negative raw value, such as -1e-12, becomes almost exactly 360 after
@@ -609,9 +609,10 @@ Public Class PVStringFloorPlan
 
     Public Overrides Sub UpdateGeometry(Optional Args As Object = Nothing)
         If SeparatedPanels Then
-            ' With explicit panels, each panel updates its own geometry and the string's box grows
-            ' to cover them.
+            ' With explicit panels, each panel updates its own geometry and the string's box is
+            ' rebuilt to cover them.
             _Panels.ToList().ForEach(Sub(p) p.UpdateGeometry(Args))
+            _BoundingBox = New VelmeMex.Geometry.Box(_Panels.First().BoundingBox.ToPolyline)
             _BoundingBox.ExpandToInclude(_Panels.Select(Function(p) p.BoundingBox))
         Else
             ' In grid mode, the bounding box is rebuilt from the tilted and rotated enclosing
@@ -770,9 +771,9 @@ Public Class PVStringFloorPlan
 
     Public ReadOnly Property TotalWidth As Double
         Get
-            ' This is modules per row × panel width, with no clearance added. For example, 7 ×
-            ' 1.134 = 7.938.
-            Return NoOfModulesPerRow * PanelWidth
+            ' This is modules per row × panel width, plus the clearance between adjacent modules.
+            ' For example, 7 × 1.134 = 7.938 with no clearance.
+            Return NoOfModulesPerRow * PanelWidth + (NoOfModulesPerRow - 1) * Project.ElectricalSettings.PVModulesClearance
         End Get
     End Property
 
