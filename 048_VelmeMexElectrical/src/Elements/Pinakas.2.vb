@@ -83,9 +83,9 @@ Public Class PinakasDimensions
 
     Public ReadOnly Property MWRequired As Integer
         Get
-            ' Fix truncates toward zero, so a partial module is dropped. For example, 230 / 17.5 =
-            ' 13.14 gives 13.
-            Return CInt(Fix(Pinakas.MaterialsTotalWidth / MATERIAL_WIDTH))
+            ' Math.Ceiling rounds up, so a partial module counts as a whole one. For example,
+            ' 230 / 17.5 = 13.14 gives 14.
+            Return CInt(System.Math.Ceiling(Pinakas.MaterialsTotalWidth / MATERIAL_WIDTH))
         End Get
     End Property
 
@@ -262,9 +262,9 @@ Public Class PinakasDimensions
 
     Public ReadOnly Property IsDrawable As Boolean
         Get
-            ' True only while capacity stays below required plus 2%. With MWRequired = 40 the
-            ' limit is 40.8, so MWTotal 39 is drawable and 41 is not.
-            Return MWTotal < (1.02 * MWRequired)
+            ' True only while capacity reaches at least required plus 2%. With MWRequired = 40 the
+            ' limit is 40.8, so MWTotal 41 is drawable and 39 is not.
+            Return MWTotal >= (1.02 * MWRequired)
         End Get
     End Property
 
@@ -422,7 +422,7 @@ Public Class ProtectiveDeviceSettings
                    .DeviceType = Libraries.CharacteristicsGroup.DeviceTypes.MCB_Curve_Z
                         Return "Curves\MCB.png"
                     Case .DeviceType = Libraries.CharacteristicsGroup.DeviceTypes.CB
-                        Return "Curves\MMS_MO"
+                        Return "Curves\MMS_MO.png"
                     Case Else
                         Return ""
                 End Select
