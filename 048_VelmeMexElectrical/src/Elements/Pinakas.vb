@@ -538,7 +538,7 @@ Namespace Elements
 
 		''' <summary>
 		''' Walks up through low voltage parent boards. It stops at a board fed from the root, a
-		''' transformer or a medium voltage board, or one with no parent board.
+		''' transformer or a board other than low voltage, or one with no parent board.
 		''' </summary>
 		Public Function GetMyLowVoltageRootNode() As Pinakas
 			Dim rootPinakas As Pinakas = Me
@@ -553,7 +553,7 @@ Namespace Elements
 						Select Case parentBoard.NodeVoltageType
 							Case NodeTypeID.LowVoltage
 								rootPinakas = rootPinakas.ParentPinakas
-							Case NodeTypeID.MediumVoltage
+							Case Else
 								Return rootPinakas
 						End Select
 				End Select
@@ -1935,6 +1935,7 @@ Namespace Elements
 					For Each swMat As SwitchgearMaterial In materialList
 						Select Case swMat.ApplicationField
 							Case Material.ApplicationsField.Switching, Material.ApplicationsField.OverCurrentProtection
+								Return True
 							Case Material.ApplicationsField.LowVoltageSurgeProtectionDevice, Material.ApplicationsField.SPDMonitoring
 								Return False
 						End Select
