@@ -23,8 +23,9 @@ Namespace Elements
 
             Dim m As Material = SwitchgearMaterials.SharedLib.GetMaterial(libMaterialguid)
             If m IsNot Nothing Then
+                Dim SavedDetail As MaterialDetails = m.MaterialDetail(libMaterialDetailsGUID)
                 libMaterial = m
-                libMaterialDetails = libMaterial.MaterialDetail(libMaterialDetailsGUID)
+                libMaterialDetails = SavedDetail
             Else
                 ' Fallback when the material GUID is not in the shared library: every detail of
                 ' every material is compared by GUID string; with no match both references keep
@@ -33,8 +34,8 @@ Namespace Elements
                     For Each Material In Category.GetMaterials
                         For Each MaterialDetails As MaterialDetails In Material.MaterialDetails
                             If MaterialDetails.guid.ToString = libMaterialDetailsGUID.ToString Then
-                                libMaterialDetails = MaterialDetails
                                 libMaterial = MaterialDetails.Material
+                                libMaterialDetails = MaterialDetails
                             End If
                         Next
                     Next
