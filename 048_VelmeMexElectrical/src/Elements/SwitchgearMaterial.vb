@@ -61,8 +61,9 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
                         ' several details share the GUID, the last one found is kept along with
                         ' its parent material.
                         If md.guid.ToString = Me.LibMaterialDetailsGUID.ToString Then
-                            Me.LibMaterialDetails = md
+                            Me._libMaterialGUID.Value = md.Material.guid.ToString
                             Me.LibMaterial = md.Material
+                            Me.LibMaterialDetails = md
                         End If
                     Next
                 Next
@@ -1258,7 +1259,7 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' </summary>
     Private ReadOnly Property CurrentRatio As Double
         Get
-            If Me.CharacteristicsGroup.DeviceType = Libraries.CharacteristicsGroup.DeviceTypes.OvercurrentProtectionRelay AndAlso Me.LibMaterial IsNot Nothing AndAlso Me.LibMaterialDetails IsNot Nothing Then
+            If Me.LibMaterial IsNot Nothing AndAlso Me.LibMaterial.CharacteristicsGroup IsNot Nothing AndAlso Me.CharacteristicsGroup.DeviceType = Libraries.CharacteristicsGroup.DeviceTypes.OvercurrentProtectionRelay AndAlso Me.LibMaterialDetails IsNot Nothing Then
 
                 Select Case Me.LibMaterial.AmmeterConnection
                     Case Material.AmmeterConnections.Directly
