@@ -485,7 +485,7 @@ Public Class eSymbol
             ' entries.
             If Me.ToolCollection <> SymbolCategory.Pinakes Then
                 Return New List(Of String) From {
-                    "Rotation", "Color", "ShowTag", "Tag", "TagxtHeight",
+                    "Rotation", "Color", "ShowTag", "Tag", "TagHeight",
                     "Scale", "Elevation",
                     "Power", "IP", "Pinakas", "Circuit", "Room"
                 }
