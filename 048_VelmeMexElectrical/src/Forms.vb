@@ -53,7 +53,9 @@ Public Class Forms
 
         'Populate the Tree
         MyTree.Nodes.Clear()
+        Dim oldImageList As System.Windows.Forms.ImageList = MyTree.ImageList
         MyTree.ImageList = myImageList
+        If oldImageList IsNot Nothing AndAlso oldImageList IsNot myImageList Then oldImageList.Dispose()
 
         Dim ppcNodesRootNode As TreeNode = MyTree.Nodes.Add("ROOT", Strings.LocalizedString("NormalPower"), "PPCNode", "PPCNode")
         ' Group headers carry a criticality value or a collection as Tag, not an element, so code
@@ -197,21 +199,22 @@ Public Class Forms
 
         theNode = pinakasNode.Nodes.Add(String.Format("B:{0}", BusBarToAdd.guid), Name, theImage, theImage)
         theNode.Tag = BusBarToAdd
-        ' ActivePinakas must be set. Its extra incomer circuits are listed under every busbar node
-        ' this method creates, nested ones included, since the loop does not depend on
-        ' BusBarToAdd.
-        For Each ACircuit As Circuit In ActivePinakas.ExtraIncomerCircuits
-            IncomerName = ACircuit.Load.Name
-            If ACircuit.OvercurrentMaterial IsNot Nothing Then
-                Letters = ""
-                If Not ACircuit.OvercurrentMaterial.LibMaterial.CharacteristicsGroup.Letter = "" Then Letters = ACircuit.OvercurrentMaterial.LibMaterial.CharacteristicsGroup.Letter
-                ' This label drops the load name. Example: code "MCB", letter "B", In 40 gives
-                ' "INCOMER MCB B40A".
-                IncomerName = String.Format("INCOMER {0} {1}{2}A", ACircuit.OvercurrentMaterial.LibMaterial.Code, Letters, ACircuit.In)
-            End If
-            Dim aNode As TreeNode = theNode.Nodes.Add(String.Format("C:{0}", ACircuit.guid), IncomerName, "Circuit", "Circuit")
-            aNode.Tag = ACircuit
-        Next
+        ' ActivePinakas must be set. Its extra incomer circuits are listed once, under its main
+        ' busbar node only.
+        If BusBarToAdd Is ActivePinakas.MainBusbar Then
+            For Each ACircuit As Circuit In ActivePinakas.ExtraIncomerCircuits
+                IncomerName = ACircuit.Load.Name
+                If ACircuit.OvercurrentMaterial IsNot Nothing Then
+                    Letters = ""
+                    If Not ACircuit.OvercurrentMaterial.LibMaterial.CharacteristicsGroup.Letter = "" Then Letters = ACircuit.OvercurrentMaterial.LibMaterial.CharacteristicsGroup.Letter
+                    ' This label drops the load name. Example: code "MCB", letter "B", In 40 gives
+                    ' "INCOMER MCB B40A".
+                    IncomerName = String.Format("INCOMER {0} {1}{2}A", ACircuit.OvercurrentMaterial.LibMaterial.Code, Letters, ACircuit.In)
+                End If
+                Dim aNode As TreeNode = theNode.Nodes.Add(String.Format("C:{0}", ACircuit.guid), IncomerName, "Circuit", "Circuit")
+                aNode.Tag = ACircuit
+            Next
+        End If
         For Each aBusbarElement As BusbarElement In BusBarToAdd.BusBarElements
             Select Case True
                 ' Select Case True takes the first true case. Circuits need the exact Circuit type
@@ -391,7 +394,9 @@ Public Class Forms
             SelectedNodeTag = MyTree.SelectedNode.Tag
         End If
         MyTree.Nodes.Clear()
+        Dim oldImageList As System.Windows.Forms.ImageList = MyTree.ImageList
         MyTree.ImageList = myImageList
+        If oldImageList IsNot Nothing AndAlso oldImageList IsNot myImageList Then oldImageList.Dispose()
         Dim image As String = GetPanelNodeImageIndex(ActivePinakas, Project)
         Dim pinakasNode As TreeNode = MyTree.Nodes.Add(String.Concat("P:", ActivePinakas.guid.ToString), ActivePinakas.ShortName, image, image)
         pinakasNode.Tag = ActivePinakas
@@ -552,10 +557,16 @@ Public Class Forms
     End Function
 
     Public Shared Sub RefreshPanelTreeNames(ByRef MyTree As TreeView)
-        For Each aNode As TreeNode In MyTree.Nodes
-            ' Only top-level nodes are renamed, and each of their tags must be a DistributionNode
-            ' or the cast throws.
-            aNode.Text = CType(aNode.Tag, DistributionNode).NameWithDataAndCable
+        RefreshPanelTreeNodeNames(MyTree.Nodes)
+    End Sub
+
+    Private Shared Sub RefreshPanelTreeNodeNames(ByVal Nodes As TreeNodeCollection)
+        For Each aNode As TreeNode In Nodes
+            ' Nodes at every depth whose tag is a DistributionNode are renamed; other tags are
+            ' skipped.
+            Dim aDistributionNode As DistributionNode = TryCast(aNode.Tag, DistributionNode)
+            If aDistributionNode IsNot Nothing Then aNode.Text = aDistributionNode.NameWithDataAndCable
+            RefreshPanelTreeNodeNames(aNode.Nodes)
         Next
     End Sub
 
