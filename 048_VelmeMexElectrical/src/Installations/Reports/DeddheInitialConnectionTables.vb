@@ -48,9 +48,11 @@ Public Class DeddheInitialConnectionTables
                             ' and number 2.
                             Dim groupIndex As Integer = Math.Floor(e.Row.Index / 3)
                             Dim number As Integer = e.Row.Index Mod 3 + 1
-                            ' Replaces the stored number in cell 0 with a group label for display.
-                            ' Column 0 is NoEdit in this table.
-                            e.Row.Cells(0).Value = groups(groupIndex) + " " + number.ToString
+                            ' Shows a group label for the stored number in cell 0, leaving the value
+                            ' as it is. Column 0 is NoEdit in this table.
+                            Dim labels As New Infragistics.Win.ValueList()
+                            labels.ValueListItems.Add(e.Row.Cells(0).Value, groups(groupIndex) + " " + number.ToString)
+                            e.Row.Cells(0).ValueList = labels
                         End Sub)
             End If
             AddHandler Grid.AfterCellUpdate, AddressOf AfterCellUpdate
