@@ -279,7 +279,7 @@ Public Class Deddhe_Request_A
         tab2.AddCell(FormData.GetFieldValue("Επαγγελματικά ψυγεία KW", True), SmallArial6, Nothing, Style.HorizontalAlignments.Right, Style.VerticalAlignments.Middle, 1, 1, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05)
         tab2.AddCell(FormData.GetFieldValue("Επαγγελματικά ψυγεία Φάσεις", True), SmallArial6, Nothing, Style.HorizontalAlignments.Right, Style.VerticalAlignments.Middle, 1, 1, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05)
 
-        tab2.AddCell("Απαιτούνται μετρητές", Nothing, Nothing, , , 4, 1, Nothing, Nothing, Nothing, Nothing, 0.05, 0.05, 0.05, 0.05)
+        tab2.AddCell("Απαιτούνται μετρητές " & FormData.GetFieldValue("Απαιτούνται μετρητές", True), Nothing, Nothing, , , 4, 1, Nothing, Nothing, Nothing, Nothing, 0.05, 0.05, 0.05, 0.05)
 
         tab2.AddCell("Ηλεκτροσυγκολλήσεις", SmallArial6, Nothing, Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 1, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05)
         tab2.AddCell(FormData.GetFieldValue("Ηλεκτροσυγκολλήσεις HP", True), SmallArial6, Nothing, Style.HorizontalAlignments.Right, Style.VerticalAlignments.Middle, 1, 1, 0.01, 0.01, 0.01, 0.01, 0.05, 0.05, 0.05, 0.05)
