@@ -153,8 +153,7 @@ Namespace Installations.Reports
             Doc.Add(P04)
 
             Dim P05 As New Documents.Paragraph("Ο " & FormData.GetFieldValue("Εγκαταστάτης") & " ηλεκτρολόγος - εγκαταστάτης, κάτοχος αδείας με στοιχεία: " & vbCrLf &
-                                               "Κατηγορία " & FormData.GetFieldValue("Κατηγορία άδειας") & " Ειδικότητα  " & FormData.GetFieldValue("Ειδικότητα") & "Αριθ " & FormData.GetFieldValue("Αριθμός άδειας") & vbCrLf &
-                                               "    (οικία ή κατάστημα ή πηγάδι κλπ.)              (πόλη ή χωριό)", ArialNoSpace)
+                                               "Κατηγορία " & FormData.GetFieldValue("Κατηγορία άδειας") & " Ειδικότητα  " & FormData.GetFieldValue("Ειδικότητα") & "Αριθ " & FormData.GetFieldValue("Αριθμός άδειας"), ArialNoSpace)
             Doc.Add(P05)
 
             Dim P06 As New Documents.Paragraph("Ημερομηνία λήξεως ισχύος " & FormData.GetFieldValue("Ημερομηνία λήξης ισχύος") & " δηλώνω υπεύθυνα ότι ανέλαβα την εκτέλεση της εσωτερικής" & vbCrLf &
