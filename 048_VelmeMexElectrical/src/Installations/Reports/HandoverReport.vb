@@ -632,7 +632,7 @@ Namespace Installations.Reports
 
                 UpdateRowCellTotalNumberOfSymbols(totalNumberOfSymbols, symbolRow.Index, table, symbolTableRowIndexesWithExtraCell)
                 UpdateRowCellTotalKwsLighnting(totalSymbolKwsLighting, symbolRow.Index, table, symbolTableRowIndexesWithExtraCell)
-                UpdateCellTotalKwsMachineries(totalSymbolKwsMachineries, symbolRow.Index, table, 16, symbolTableRowIndexesWithExtraCell)
+                UpdateCellTotalKwsMachineries(totalSymbolKwsMachineries, symbolRow.Index, table, 15, symbolTableRowIndexesWithExtraCell)
             Next
         End Sub
 
@@ -690,7 +690,7 @@ Namespace Installations.Reports
             ' and the lighting total.
             Dim totalKwsMachineriesCellIndex As Integer = 20
             ' Rows whose index is at or below the given limit get no machinery value. The main
-            ' page passes 16, and the extra pages pass 0, so every symbol row there gets one. On
+            ' page passes 15, and the extra pages pass 0, so every symbol row there gets one. On
             ' the main page the electrical-equipment rows 2 to 15 share a single blank cell
             ' spanning their machinery column.
             If rowIndex <= totalKwsMachineriesStartingRowIndex Then Exit Sub
