@@ -85,7 +85,7 @@ Public Class HandoverReportELOT60364
         MyBase.EvenPageHeader = Nothing
         MyBase.EvenPageFooter = HeadersFooters.ReportsFooter(_Doc, MyBase.PageNetWidth, False, "", " ", "ΦΕΚ Β'4654/8.10.2021", $"PanelCAD/{MyBase.GetType().Name}", False, "")
         MyBase.OddPageHeader = Nothing
-        MyBase.OddPageFooter = HeadersFooters.ReportsFooter(_Doc, MyBase.PageNetWidth, False, "", " ", "ΦΕΚ Β'4654/8.10.2021", MyBase.GetType().Name, False, "")
+        MyBase.OddPageFooter = HeadersFooters.ReportsFooter(_Doc, MyBase.PageNetWidth, False, "", " ", "ΦΕΚ Β'4654/8.10.2021", $"PanelCAD/{MyBase.GetType().Name}", False, "")
 
     End Sub
 #End Region
@@ -314,9 +314,6 @@ Public Class HandoverReportELOT60364
                     Dim room = Rooms(i)
                     For Each Symbol In Symbols
                         Dim rSymbol = Symbol.LibSymbol.Report201Row
-                        If IsMainSymbolPage AndAlso Not IsFirstPage AndAlso Symbol.LibSymbol.Report201Row > 16 AndAlso rSymbol < 24 Then
-                            rSymbol += 7
-                        End If
                         ' C and D lists hold only Report201Row 0 symbols, so on extra pages every
                         ' symbol takes its row from the two dictionaries built above.
                         If Not IsMainSymbolPage AndAlso rSymbol = 0 Then
