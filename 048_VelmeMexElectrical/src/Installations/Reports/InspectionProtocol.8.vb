@@ -65,9 +65,15 @@ Namespace Installations.Reports
             With T
                 .Cell_ActiveStyle = Arial10
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.Left
-                ' This differs from TitleAndPage. Here ELOT60364 falls into Case Else and is
-                ' printed with the 1955 regulation wording.
+                ' As in TitleAndPage, ELOT60364 and ELOTHD384 each print their own norm. Any other
+                ' norm falls into Case Else and is printed with the 1955 regulation wording.
                 Select Case _IP.AccordingToIndex
+                    Case Installations.InspectionProtocol.Norm.ELOT60364
+                        .AddCell(" Πρωτόκολλο Ελέγχου Νο : " & "<b><i>" & _IP.No & vbCrLf &
+                                 "</i></b> <sub>με βάση το πρότυπο ΕΛΟΤ 60364 & την Κ.Υ.Α. Φ Α’ 50/12081/642/26.07.2006</sub> ",
+                                 Arial8, , , , 1, 1,
+                                 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05, , 1.3)
+
                     Case Installations.InspectionProtocol.Norm.ELOTHD384
                         .AddCell(" Πρωτόκολλο Ελέγχου Νο : " & "<b><i>" & _IP.No & vbCrLf &
                                  "</i></b> <sub>με βάση το πρότυπο ΕΛΟΤ HD 384 & την Κ.Υ.Α. Φ Α’ 50/12081/642/26.07.2006</sub> ",
