@@ -76,7 +76,8 @@ Public Class OptionalRCDDocument
 
 
     ''' <summary>
-    ''' Each board counts as two rows and each circuit as one. AddExtraPages advances its row
+    ''' Each board after the first counts as two rows and each circuit as one. The first board's
+    ''' header and up to 7 circuits count as the 7 rows of page 1. AddExtraPages advances its row
     ''' counter twice per board header so that it agrees with this count. Example: 30 rows gives (30
     ''' - 7) \ 20 + 2 = 1 + 2 = 3 pages.
     ''' </summary>
@@ -87,7 +88,8 @@ Public Class OptionalRCDDocument
             FinalPinakesCount += 1
             FinalCircuitsCount += item.AllFinalCircuitsWithOptionalRCD.Count
         Next
-        Dim nRows As Integer = FinalPinakesCount * 2 + FinalCircuitsCount
+        Dim FirstCount As Integer = PPCNode.GetLowVoltagePinakesWithFinalLoadsRecursive(0).AllFinalCircuitsWithOptionalRCD.Count
+        Dim nRows As Integer = FinalPinakesCount * 2 + FinalCircuitsCount - 2 - FirstCount + Math.Max(FirstCount, MAX_ROWS_FIRST_PAGE)
 
         If nRows <= MAX_ROWS_FIRST_PAGE Then
             Return 1
@@ -107,6 +109,7 @@ Public Class OptionalRCDDocument
 
         ' Must run before TitleAndPage, which prints this total.
         _nTotalPages = TotalPages(_PPCNode)
+        _PageNo = 1
 
         ' The first board is the one that goes on page 1, together with the signature stamps.
         Dim PinakasWFinalCircuitsWithOptionalRCD As Pinakas = _PPCNode.GetLowVoltagePinakesWithFinalLoadsRecursive(0)
