@@ -63,7 +63,7 @@ Namespace Installations.Reports
             EvenPageHeader = Nothing
             EvenPageFooter = HeadersFooters.ReportsFooter(_Doc, PageNetWidth, False, "", " ", "ΦΕΚ Β'4654/8.10.2021", $"PanelCAD/{Me.GetType().Name}")
             OddPageHeader = Nothing
-            OddPageFooter = HeadersFooters.ReportsFooter(_Doc, PageNetWidth, False, "", " ", "ΦΕΚ Β'4654/8.10.2021", Me.GetType.Name)
+            OddPageFooter = HeadersFooters.ReportsFooter(_Doc, PageNetWidth, False, "", " ", "ΦΕΚ Β'4654/8.10.2021", $"PanelCAD/{Me.GetType().Name}")
         End Sub
 
         ''' <summary>
