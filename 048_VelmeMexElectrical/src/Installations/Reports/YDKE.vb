@@ -183,7 +183,7 @@ Namespace Installations.Reports
             result.AddCell("<b>Στοιχεία Μελετητή</b>", , , Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Top, 4)
             result.AddCell("Ονοματεπώνυμο: " & GetDotsOrValue(Me._project.YDKE.DesignerName, 78), , , , , 4)
             result.AddCell("Διέυθυνση έδρας: " & GetDotsOrValue(Me._project.YDKE.DesignerAddress, 78), , , , , 4)
-            result.AddCell("ΑΦΜ: " & GetDotsOrValue(Me._project.YDKE.DesignerAddress, 41), , , , , 2)
+            result.AddCell("ΑΦΜ: " & GetDotsOrValue(Me._project.YDKE.DesignerAFM, 41), , , , , 2)
             result.AddCell("ΔΟΥ: " & GetDotsOrValue(Me._project.YDKE.DesignerDOY, 43), , , , , 2)
             result.AddCell("Τηλέφωνο/Fax: " & GetDotsOrValue(Me._project.YDKE.DesignerTel, 26), , , , , 2)
             result.AddCell("Email: " & GetDotsOrValue(Me._project.YDKE.DesignerEmail, 42), , , , , 2)
