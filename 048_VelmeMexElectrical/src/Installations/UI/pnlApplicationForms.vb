@@ -294,6 +294,7 @@ Public Class pnlApplicationForms
             Case "write"
                 UpdateReport()
             Case "exportpdf"
+                If MyTree.SelectedNode Is Nothing OrElse MyTree.SelectedNode.Tag Is Nothing Then Exit Select
                 ' Rewrites first, so the copied file holds the current field values.
                 UpdateReport()
                 Dim sfd As New SaveFileDialog
