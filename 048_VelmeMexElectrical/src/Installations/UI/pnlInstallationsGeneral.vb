@@ -794,6 +794,7 @@ Public Class pnlInstallationsGeneral
         document.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
         document.IsWatermarked = VelmeMex.Licensing.License.Instance.Restrictions.WatermarkedReports
         document.Sections.Add(New HandoverReport(document, _Project))
+        document.Title = document.Sections(0).Title
 
         document.Sections.Item(0).ForceEvenPageCount = False
 
@@ -951,7 +952,7 @@ Public Class pnlInstallationsGeneral
                     ' Keeps at least one generator table on each side of 1000. For example, with
                     ' one set rated 400 and one rated 20000, neither can be removed. With two sets
                     ' rated 400, either one can go.
-                    If CType(table, DieselGeneratorTable).RatedVoltage <= 1000 AndAlso _Project.DieselGeneratorSets.Where(Function(t) t.RatedVoltage < 1000).Count = 1 Then
+                    If CType(table, DieselGeneratorTable).RatedVoltage <= 1000 AndAlso _Project.DieselGeneratorSets.Where(Function(t) t.RatedVoltage <= 1000).Count = 1 Then
                         lOK = False
                         reason = ModelTable.CannotRemoveReason.IsUniqueFamilyLVGenerator
                         Exit Sub
