@@ -151,11 +151,12 @@ Public Class pnlInstallationsProtocol
         subCategory.CategoryId = _Project.YDE.EHECategoryId
         subCategory.Id = _Project.YDE.EHESubCategoryId
 
-        Dim selForm As New frmYdeInstallationCategorySelection(subCategory)
-        ' On cancel no command is raised and the project is not changed.
-        If selForm.ShowDialog() <> DialogResult.OK Then Return
+        Using selForm As New frmYdeInstallationCategorySelection(subCategory)
+            ' On cancel no command is raised and the project is not changed.
+            If selForm.ShowDialog() <> DialogResult.OK Then Return
 
-        RaiseEvent DataChanged(GetChangeYdeInstallationCategoryCommand(selForm.Selection), Me)
+            RaiseEvent DataChanged(GetChangeYdeInstallationCategoryCommand(selForm.Selection), Me)
+        End Using
         ' Only the bound controls are refreshed here. The command carries UpdateUnboundControls
         ' for the unbound ones.
         _Controls.Update("")
