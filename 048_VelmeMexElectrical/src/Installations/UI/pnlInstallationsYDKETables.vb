@@ -135,27 +135,28 @@ Public Class pnlInstallationsYDKETables
                 End While
 
             Case "addfrommaterialslibrary"
-                Dim frm As New frmSelectYDKEMaterials(Applications.Application.Current.Language)
-                If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    Dim changes As New List(Of UndoableChange)
-                    ' Sort numbers continue from the current row count. For example, with 4 rows
-                    ' and 3 picked, the new rows get 5, 6 and 7.
-                    Dim intSortno = _project.YDKE.Materials.Count
-                    For Each YDKEMat As YDKE_Material In frm.SelectedMaterials
-                        ' Each added row is the object GetCopy returns, not the one the dialog
-                        ' holds.
-                        YDKEMat = Reflection.CopyUtil.GetCopy(YDKEMat)
-                        intSortno += 1
-                        YDKEMat.SortNo = intSortno
-                        changes.Add(UndoableChange.AddToList(YDKEMat, _project.YDKE.Materials, Nothing))
-                    Next
-                    ' This is the only path that returns False. No command is raised when nothing
-                    ' was picked, but a cancelled dialog still returns True.
-                    If changes.Count = 0 Then Return False
-                    Dim cmd2 = New Command(changes, "Προσθήκη υλικών", Nothing, Nothing)
-                    RaiseEvent DataChanged(cmd2, Me)
-                    UpdateControls()
-                End If
+                Using frm As New frmSelectYDKEMaterials(Applications.Application.Current.Language)
+                    If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        Dim changes As New List(Of UndoableChange)
+                        ' Sort numbers continue from the current row count. For example, with 4 rows
+                        ' and 3 picked, the new rows get 5, 6 and 7.
+                        Dim intSortno = _project.YDKE.Materials.Count
+                        For Each YDKEMat As YDKE_Material In frm.SelectedMaterials
+                            ' Each added row is the object GetCopy returns, not the one the dialog
+                            ' holds.
+                            YDKEMat = Reflection.CopyUtil.GetCopy(YDKEMat)
+                            intSortno += 1
+                            YDKEMat.SortNo = intSortno
+                            changes.Add(UndoableChange.AddToList(YDKEMat, _project.YDKE.Materials, Nothing))
+                        Next
+                        ' This is the only path that returns False. No command is raised when nothing
+                        ' was picked, but a cancelled dialog still returns True.
+                        If changes.Count = 0 Then Return False
+                        Dim cmd2 = New Command(changes, "Προσθήκη υλικών", Nothing, Nothing)
+                        RaiseEvent DataChanged(cmd2, Me)
+                        UpdateControls()
+                    End If
+                End Using
 
             Case "exporttomaterialslibrary"
                 Dim YDKEMaterialsLibrary As New Libraries.YDKEMaterials
@@ -214,23 +215,24 @@ Public Class pnlInstallationsYDKETables
                 End While
 
             Case "addfrompersonnellibrary"
-                Dim frm As New Electrical.UI.frmSelectYDKEPersonnel(Applications.Application.Current.Language)
-                If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    Dim changes As New List(Of UndoableChange)
-                    Dim intSortno = _project.YDKE.Personnel.Count
-                    ' Sort numbers continue from the current Personnel count, as in the materials
-                    ' import.
-                    For Each PersonLibrary As YDKE_Employee In frm.SelectedPersonnel
-                        PersonLibrary = Reflection.CopyUtil.GetCopy(PersonLibrary)
-                        intSortno += 1
-                        PersonLibrary.SortNo = intSortno
-                        changes.Add(UndoableChange.AddToList(PersonLibrary, _project.YDKE.Personnel, Nothing))
-                    Next
-                    If changes.Count = 0 Then Return False
-                    Dim cmd2 = New Command(changes, "Προσθήκη προσωπικού", Nothing, Nothing)
-                    RaiseEvent DataChanged(cmd2, Me)
-                    UpdateControls()
-                End If
+                Using frm As New Electrical.UI.frmSelectYDKEPersonnel(Applications.Application.Current.Language)
+                    If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        Dim changes As New List(Of UndoableChange)
+                        Dim intSortno = _project.YDKE.Personnel.Count
+                        ' Sort numbers continue from the current Personnel count, as in the materials
+                        ' import.
+                        For Each PersonLibrary As YDKE_Employee In frm.SelectedPersonnel
+                            PersonLibrary = Reflection.CopyUtil.GetCopy(PersonLibrary)
+                            intSortno += 1
+                            PersonLibrary.SortNo = intSortno
+                            changes.Add(UndoableChange.AddToList(PersonLibrary, _project.YDKE.Personnel, Nothing))
+                        Next
+                        If changes.Count = 0 Then Return False
+                        Dim cmd2 = New Command(changes, "Προσθήκη προσωπικού", Nothing, Nothing)
+                        RaiseEvent DataChanged(cmd2, Me)
+                        UpdateControls()
+                    End If
+                End Using
 
             Case "exporttopersonnellibrary"
                 Dim YDKEPersonnelLibrary As New Libraries.YDKEPersonnel
@@ -376,7 +378,9 @@ Public Class pnlInstallationsYDKETables
             Dim myStream = New System.IO.MemoryStream(myBinary)
             ' The stream is left open because an Image loaded with Image.FromStream needs its
             ' stream for as long as the image is used.
+            Dim oldImage = PictureBoxMaterials.Image
             PictureBoxMaterials.Image = Image.FromStream(myStream)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
 
     End Sub
@@ -389,7 +393,9 @@ Public Class pnlInstallationsYDKETables
         Else
             Dim myBinary = Convert.FromBase64String(myString)
             Dim myStream = New System.IO.MemoryStream(myBinary)
+            Dim oldImage = PictureBoxPersonnel.Image
             PictureBoxPersonnel.Image = Image.FromStream(myStream)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
 
     End Sub
