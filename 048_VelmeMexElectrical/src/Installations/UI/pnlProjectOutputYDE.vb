@@ -621,9 +621,6 @@ Partial Public Class pnlProjectOutputYDE
     Private Sub UpdateTreeAfterUndoOrRedo()
         lCheckByCode = True
         UpdateTreeNodesFromSelections(_Project.ReportSettings, ReportsTree)
-        ' PanelsTree is matched against the same chapter keys; PanelsTree_AfterCheck ignores
-        ' lCheckByCode, so each change still cascades to children.
-        UpdateTreeNodesFromSelections(_Project.ReportSettings, PanelsTree)
         lCheckByCode = False
     End Sub
 
@@ -825,6 +822,7 @@ Partial Public Class pnlProjectOutputYDE
         Next
 
         MessageBox.Show($"{progress} {Strings("MsgDrawingsFilesWereSavedInFolder")} :{vbCrLf}{_Project.ReportSettings.ExportFolder}", Strings("CaptionExportToAutocad"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+        doc.Dispose()
         Return True
     End Function
 
