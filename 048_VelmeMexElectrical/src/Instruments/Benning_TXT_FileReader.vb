@@ -44,7 +44,7 @@ Namespace Instruments
                         Case "I,IstepA0°"
                             men.Symbol = "Id"
                         Case "Uci", "Uc"
-                            men.Symbol = "t"
+                            men.Symbol = "Ut"
                     End Select
                 Next
             Next
@@ -239,7 +239,7 @@ Namespace Instruments
                     'Uc:; [V] Uc:
                     'MESS
                     'Uc:
-                    mb.GroupType = Elements.Measurement.Types.ZLINE
+                    mb.GroupType = Elements.Measurement.Types.RCD_Uc
                     mb.Measurements.Add(New Instruments.Measurement("Idn", GetValue(s, "Idn:", "mA"), "mA"))
                     mb.Measurements.Add(New Instruments.Measurement("Uc", GetValue(s, "Uc:", "V"), "V"))
                 ElseIf s.ToUpper.Contains("RCD AUTO") Then
