@@ -50,6 +50,7 @@ Namespace Instruments
         Private Function GetMeasurements(filename As String) As MeasurementFile
 
             _dt = GetDatatable(filename)
+            _RowIndex = 0
 
             Dim measurementFile As New MeasurementFile("MacroTestG3", filename)
 
@@ -95,7 +96,7 @@ Namespace Instruments
             If CurrentRow Is Nothing Then Return Nothing
 
             'Set Measurement Date from the text of the group's first row
-            Dim t = rowText.Split(CurrentRow.Item(2).ToString.ToCharArray)
+            Dim t = rowText.Split({CurrentRow.Item(2).ToString}, StringSplitOptions.None)
             Dim date_part As String
             If t.Length > 1 Then
                 date_part = t(1)
