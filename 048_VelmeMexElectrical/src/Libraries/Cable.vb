@@ -408,8 +408,8 @@ Public Class CableRatedVoltage
         Item.CableRatedVoltage = Me
     End Sub
     Private Sub CableTypes_RemovedItem(Sender As IList(Of CableType), Item As CableType)
-        ' A removed type loses its back-reference and is left with Nothing.
-        Item.CableRatedVoltage = Nothing
+        ' A removed type that still points at this voltage loses its back-reference and is left with Nothing.
+        If Item.CableRatedVoltage Is Me Then Item.CableRatedVoltage = Nothing
     End Sub
 
     Public Property guid As Guid Implements ISerializable.guid
