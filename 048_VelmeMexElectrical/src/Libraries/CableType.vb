@@ -231,37 +231,35 @@ Namespace Libraries
             End Get
         End Property
         ''' <summary>
-        ''' Only TPE and PVC give 143. Mineral and every other insulation give 115.
+        ''' TPE and PVC give 115, as does Mineral. Every other insulation gives 143.
         ''' </summary>
         Public ReadOnly Property k As Double
             Get
                 Select Case Me.Insulation
-                    Case Elements.CableInsulation.TPE, Elements.CableInsulation.PVC : Return 143
+                    Case Elements.CableInsulation.TPE, Elements.CableInsulation.PVC : Return 115
                     Case Elements.CableInsulation.Mineral : Return 115
-                    Case Else : Return 115
+                    Case Else : Return 143
                 End Select
             End Get
         End Property
         ''' <summary>
-        ''' Aluminium gives 0.0207, and every other conductor material gives 0.018. Aluminium's
-        ''' value is 0.0207 / 0.018 = 1.15 times the others'.
+        ''' Aluminium gives 0.0287, and every other conductor material gives 0.018. Aluminium's
+        ''' value is 0.0287 / 0.018 = about 1.6 times the others'.
         ''' </summary>
         Public ReadOnly Property resistivity As Double
             Get
                 Select Case Me.Conductor
-                    Case CableConductor.Aluminium : Return 0.0207
+                    Case CableConductor.Aluminium : Return 0.0287
                     Case Else : Return 0.018
                 End Select
             End Get
         End Property
         ''' <summary>
-        ''' The getter passes through CSng, so the value comes back at single precision. For
-        ''' example, 70.1 reads back as about 70.09999847 even though the setter stores the full
-        ''' Double.
+        ''' The getter returns the full Double that the setter stores, so 70.1 reads back as 70.1.
         ''' </summary>
         Public Property MaxTemperature As Double
             Get
-                Return CSng(Me._MaxTemperature.Value)
+                Return Me._MaxTemperature.Value
             End Get
             Set(ByVal value As Double)
                 Me._MaxTemperature.Value = value
