@@ -257,6 +257,7 @@ Public Class CharacteristicsGroup
 				End If
 
 				' Image.FromFile keeps the file open while the returned image is alive.
+				If StoredImage IsNot Nothing Then StoredImage.Dispose()
 				StoredImage = System.Drawing.Image.FromFile(FileName)
 				StoredImagePath = ImagePath
 			End If
@@ -401,7 +402,7 @@ Public Class CharacteristicsGroup
 			End Select
 		End Get
 		Set(value As String)
-			' For a language not listed, the value is not stored anywhere. This differs from the
+			' For a language not listed, the value is stored as the English name, matching the
 			' getter, which falls back to English.
 			Select Case Applications.Application.Current.Language.ToLowerInvariant
 				Case "greek"
@@ -447,6 +448,7 @@ Public Class CharacteristicsGroup
 				Case "turkish"
 					NameTurkish = value
 				Case Else
+					NameEnglish = value
 			End Select
 		End Set
 	End Property
@@ -737,13 +739,13 @@ Public Class CharacteristicsGroup
 	Public Function GetDevice([In] As Double) As CharacteristicDevice
 		' Returns the device with the same rating as In, allowing a tolerance of 0.0001, or else
 		' the next larger rating rather than the nearest one. With ratings 10, 16 and 20, In =
-		' 16.00005 gives 16, In = 17 gives 20, and In = 25 gives 20, the last device. Starting
-		' PrevDev at the first device makes the first iteration compare that device with itself.
+		' 16.00005 gives 16, In = 17 gives 20, and In = 25 gives 20, the last device. PrevDev
+		' starts at the first device and ends at the last one.
 		Dim PrevDev As CharacteristicDevice = Devices(0)
 		For Each Dev As CharacteristicDevice In Devices
 			If Math.Abs([In] - Dev.In) < 0.0001 Then
 				Return Dev
-			ElseIf [In] > PrevDev.In AndAlso [In] < Dev.In Then
+			ElseIf [In] < Dev.In Then
 				Return Dev
 			Else
 				PrevDev = Dev
