@@ -385,7 +385,11 @@ Public Class FeederCategory
             Return _Feeders
         End Get
         Set(value As TList(Of Feeder))
+            RemoveHandler _Feeders.AddedItem, AddressOf Feeders_AddedItem
+            RemoveHandler _Feeders.RemovedItem, AddressOf Feeders_RemovedItem
             _Feeders = value
+            AddHandler _Feeders.AddedItem, AddressOf Feeders_AddedItem
+            AddHandler _Feeders.RemovedItem, AddressOf Feeders_RemovedItem
         End Set
     End Property
     Private _Feeders As New TList(Of Feeder)
