@@ -50,8 +50,10 @@ Namespace Libraries
             ' Cleared so Open fills the list only from the file and the seeded copies are not
             ' doubled. If Open throws, construction continues with an empty list.
             _FeederCategories.Clear()
+            Dim opened As Boolean = False
             Try
                 Open(Me)
+                opened = True
             Catch ex As System.Exception
             End Try
 
@@ -70,7 +72,7 @@ Namespace Libraries
                         End If
                     Next
                 Next
-                Me.Save()
+                If opened Then Me.Save()
             End If
 
         End Sub
@@ -316,9 +318,9 @@ Namespace Libraries
                     Feeder.MadeBy = newrow.Item("Made_By").ToString
                     Feeder.Comments = newrow.Item("Comments").ToString
                     Feeder.FeedCirNo = newrow.Item("FEEDCIRNO").ToString
-                    ' Every ';'-separated piece goes through CInt; an empty materialList or an
-                    ' empty piece throws. IDs with no matching shared material are skipped.
-                    For Each mID As String In newrow.Item("materialList").ToString.Split(";"c)
+                    ' Every non-empty ';'-separated piece goes through CInt; empty pieces are
+                    ' skipped. IDs with no matching shared material are skipped.
+                    For Each mID As String In newrow.Item("materialList").ToString.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                         Dim mat As Material = Electrical.Libraries.SwitchgearMaterials.SharedLib.GetMaterial(CInt(mID))
                         If mat IsNot Nothing Then
                             Feeder.MaterialGUIDs.Add(mat.guid.ToString)
