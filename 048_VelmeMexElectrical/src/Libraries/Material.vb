@@ -149,7 +149,7 @@ Namespace Libraries
         Public _PhaseAlternativeIncomerSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(Me, "", "", , , , , , False, "Cat_Application", SchemaInfo.PropType.ObjectFromTable, False)
         Private _NameSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(Me, "", "", , , , , , False, "Cat_GeneralData")
         ''' <summary>
-        ''' Filled on the first read of SinglelineSymbol and not cleared afterwards.
+        ''' Filled on the first read of SinglelineSymbol and cleared when SingleLineBlock_IEC is set.
         ''' </summary>
         Private _CachedSingleLineSymbol As Object = Nothing
 
@@ -644,6 +644,7 @@ Namespace Libraries
             End Get
             Set(ByVal Value As String)
                 _BlockIEC.Value = Value
+                _CachedSingleLineSymbol = Nothing
             End Set
         End Property
 
@@ -1114,8 +1115,8 @@ Namespace Libraries
                 End Select
             End Get
             Set(value As String)
-                ' Unlike the getter, an unlisted language has no Case Else here. In that case the
-                ' assignment is dropped and no name field changes.
+                ' As in the getter, an unlisted language falls to Case Else here. In that case the
+                ' English name is written.
                 Select Case Application.Current.Language.ToLowerInvariant
                     Case "greek" : NameGreek = value
                     Case "czech" : NameCzech = value
@@ -1138,6 +1139,8 @@ Namespace Libraries
                     Case "spanish" : NameSpanish = value
                     Case "swedish" : NameSwedish = value
                     Case "turkish" : NameTurkish = value
+
+                    Case Else : NameEnglish = value
                 End Select
             End Set
         End Property
@@ -1402,8 +1405,8 @@ Namespace Libraries
 
         Public ReadOnly Property SinglelineSymbol As Symbol
             Get
-                ' The symbol is looked up once and then cached. Changing SingleLineBlock_IEC
-                ' afterwards does not clear the cache, so the old symbol is still returned. If the
+                ' The symbol is looked up once and then cached. Setting SingleLineBlock_IEC
+                ' clears the cache, so the next read looks up the new block. If the
                 ' lookup yields Nothing, the next read queries again.
                 If _CachedSingleLineSymbol Is Nothing Then _CachedSingleLineSymbol = Symbols.SharedLib.GetSymbol(SingleLineBlock_IEC)
                 Return _CachedSingleLineSymbol
