@@ -75,8 +75,8 @@ Namespace Libraries
 				End Select
 			End Get
 			Set(value As String)
-				' An unlisted language matches no case, so the value is not stored at all. Unlike
-				' the getter, the setter does not fall back to NameEnglish.
+				' An unlisted language matches no case, so the value is stored in NameEnglish. Like
+				' the getter, the setter falls back to NameEnglish.
 				Select Case Applications.Application.Current.Language.ToLowerInvariant()
 					Case "greek" : NameGreek = value
 					Case "czech" : NameCzech = value
@@ -99,6 +99,7 @@ Namespace Libraries
 					Case "spanish" : NameSpanish = value
 					Case "swedish" : NameSwedish = value
 					Case "turkish" : NameTurkish = value
+					Case Else : NameEnglish = value
 				End Select
 			End Set
 		End Property
