@@ -233,17 +233,17 @@ Namespace Libraries
     End Property
 
     ''' <summary>
-    ''' GUIDs are compared as lowercase invariant strings. A Nothing right operand is never equal.
+    ''' GUIDs are compared as lowercase invariant strings. A Nothing operand equals only another Nothing.
     ''' </summary>
     Public Shared Operator =(e1 As PPCSupply, e2 As PPCSupply) As Boolean
-      If e2 Is Nothing Then Return False
+      If e1 Is Nothing OrElse e2 Is Nothing Then Return e1 Is e2
       Return (e1.guid.ToString.ToLower(System.Globalization.CultureInfo.InvariantCulture) = e2.guid.ToString.ToLower(System.Globalization.CultureInfo.InvariantCulture))
     End Operator
     ''' <summary>
-    ''' Mirrors the = operator, so a Nothing right operand always counts as different.
+    ''' Mirrors the = operator, so a Nothing operand counts as different unless both are Nothing.
     ''' </summary>
     Public Shared Operator <>(e1 As PPCSupply, e2 As PPCSupply) As Boolean
-      If e2 Is Nothing Then Return True
+      If e1 Is Nothing OrElse e2 Is Nothing Then Return e1 IsNot e2
       Return (e1.guid.ToString.ToLower(System.Globalization.CultureInfo.InvariantCulture) <> e2.guid.ToString.ToLower(System.Globalization.CultureInfo.InvariantCulture))
     End Operator
   End Class
