@@ -105,6 +105,15 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub FloorOpacity_AppliesToWallsSketchedAfterIt()
+      ' The 3-D opacity dialog keys a floor's opacity by the floor's guid.
+      bld.ViewSettings.SetElementGroupOpacity(bld.ActiveFloor.guid.ToString, 50)
+      DrawBoxOfWalls()
+      Dim bodies = pnl.Doc3d.Model.Entities.OfType(Of VectorDraw.Professional.vdFigures.vdPolyface).ToList
+      Assert.IsTrue(bodies.Count >= 4 AndAlso bodies.All(Function(f) f.PenColor.AlphaBlending = 50))
+    End Sub
+
+    <TestMethod>
     Public Sub EnvelopeTab_AddsAConstructionTypeToTheProject()
       Dim count = bld.ConstructionTypes.Count
       VelmeMex.Tests.Abbreviations.ClickRibbonTab("TabBuildingEnvelope")
