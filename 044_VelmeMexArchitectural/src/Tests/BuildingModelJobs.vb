@@ -114,6 +114,17 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub ImportOfADamagedFile_LeavesNoWaitCursor()
+      Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "damaged-building.heatingproj")
+      IO.File.WriteAllText(file, "<Building")
+      Try
+        pnl.ImportBuilding(file)
+      Catch ex As Exception
+      End Try
+      Assert.AreNotEqual(Cursors.WaitCursor, pnl.pnlVD2DBig.Cursor)
+    End Sub
+
+    <TestMethod>
     Public Sub EnvelopeTab_AddsAConstructionTypeToTheProject()
       Dim count = bld.ConstructionTypes.Count
       VelmeMex.Tests.Abbreviations.ClickRibbonTab("TabBuildingEnvelope")
