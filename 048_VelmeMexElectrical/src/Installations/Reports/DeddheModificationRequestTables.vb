@@ -53,7 +53,9 @@ Public Class DeddheModificationRequestTables
                         ' 2". A tenth row would index past RowKeys and throw.
                         Dim rowKeyIndex = Math.Floor(r.Row.Index / 3)
                         Dim rowKeyItem = (r.Row.Index Mod 3) + 1
-                        r.Row.Cells(0).Value = RowKeys(rowKeyIndex) + " " + rowKeyItem.ToString
+                        Dim labels As New Infragistics.Win.ValueList()
+                        labels.ValueListItems.Add(r.Row.Cells(0).Value, RowKeys(rowKeyIndex) + " " + rowKeyItem.ToString)
+                        r.Row.Cells(0).ValueList = labels
                     End Sub
             End If
             AddHandler Me.Grid.AfterCellUpdate, AddressOf AfterCellUpdate
@@ -137,9 +139,9 @@ Public Class DeddheModificationRequestTables
                 Dim rows = New List(Of String)
                 For Each rowKey In rowKeys
                     For rowKeyItem = 1 To 3
-                        ' The first field holds 1 to 3. The grid overwrites it through
-                        ' InitializeRow with the row key and number. The nine rows match the
-                        ' three-per-key mapping there.
+                        ' The first field holds 1 to 3. The grid shows it through InitializeRow
+                        ' as the row key and number. The nine rows match the three-per-key
+                        ' mapping there.
                         rows.Add(String.Join(vbTab, rowKeyItem.ToString, "", "", "", "", "", "", ""))
                     Next
                 Next
