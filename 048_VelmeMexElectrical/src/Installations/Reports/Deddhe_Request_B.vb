@@ -361,7 +361,7 @@ Namespace Installations.Reports
             table4.AddCell(FormData.GetFieldValue("Επαγγελματικά ψυγεία KW", True), ExtraSmallArialStyle, , Style.HorizontalAlignments.Right, Style.VerticalAlignments.Middle, 1, 1, 0.01F, 0.01F, 0.01F, 0.01F, 0.05F, 0.05F, 0.05F, 0.05F)
             table4.AddCell(FormData.GetFieldValue("Επαγγελματικά ψυγεία Φάσεις", True), ExtraSmallArialStyle, , Style.HorizontalAlignments.Right, Style.VerticalAlignments.Middle, 1, 1, 0.01F, 0.01F, 0.01F, 0.01F, 0.05F, 0.05F, 0.05F, 0.05F)
 
-            table4.AddCell("Απαιτούνται μετρητές", , , , , 4, 1, , , , , 0.05F, 0.05F, 0.05F, 0.05F)
+            table4.AddCell("Απαιτούνται μετρητές " & FormData.GetFieldValue("Απαιτούνται μετρητές", True), , , , , 4, 1, , , , , 0.05F, 0.05F, 0.05F, 0.05F)
 
             table4.AddCell("Ηλεκτροσυγκολλήσεις", ExtraSmallArialStyle, , Style.HorizontalAlignments.Center, Style.VerticalAlignments.Middle, 1, 1, 0.01F, 0.01F, 0.01F, 0.01F, 0.05F, 0.05F, 0.05F, 0.05F)
             table4.AddCell(FormData.GetFieldValue("Ηλεκτροσυγκολλήσεις HP", True), ExtraSmallArialStyle, , Style.HorizontalAlignments.Right, Style.VerticalAlignments.Middle, 1, 1, 0.01F, 0.01F, 0.01F, 0.01F, 0.05F, 0.05F, 0.05F, 0.05F)
