@@ -753,7 +753,7 @@ Public Partial Class pnlElectricalGeneral
                 End If
                 If cat = Categories.DieselGeneratorSets Then
                     If DirectCast(table, DieselGeneratorTable).RatedVoltage <= 1000 Then
-                        If _Project.DieselGeneratorSets.ToList.Where(Function(t) t.RatedVoltage < 1000).Count = 1 Then
+                        If _Project.DieselGeneratorSets.ToList.Where(Function(t) t.RatedVoltage <= 1000).Count = 1 Then
                             lOK = False
                             reason = ModelTable.CannotRemoveReason.IsUniqueFamilyLVGenerator
                             Exit Sub
