@@ -105,8 +105,8 @@ Public Class FeederCategory
             End Select
         End Get
         Set(value As String)
-            ' Setting under a language not listed in this Select changes no stored name, not even
-            ' the English one. A following read of Name then still returns the English value.
+            ' A language not listed in this Select stores the English name, which the getter
+            ' returns for it.
             Select Case Application.Current.Language.ToLowerInvariant
                 Case "greek" : NameGreek = value
                 Case "czech" : NameCzech = value
@@ -129,6 +129,7 @@ Public Class FeederCategory
                 Case "spanish" : NameSpanish = value
                 Case "swedish" : NameSwedish = value
                 Case "turkish" : NameTurkish = value
+                Case Else : NameEnglish = value
             End Select
         End Set
     End Property
