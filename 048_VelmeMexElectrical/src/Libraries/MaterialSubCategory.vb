@@ -93,8 +93,8 @@ Public Class MaterialSubCategory
         Set(value As String)
             ' use the current Language
             Select Case Application.Current.Language.ToLowerInvariant
-                ' A language not listed here matches no case, so the assignment is dropped and
-                ' every stored name stays as it was.
+                ' A language not listed here matches no case and, as in the getter, falls
+                ' through to the English name after the Select.
                 Case "greek" : NameGreek = value : Return
                 Case "czech" : NameCzech = value : Return
                 Case "danish" : NameDanish = value : Return
@@ -117,6 +117,7 @@ Public Class MaterialSubCategory
                 Case "swedish" : NameSwedish = value : Return
                 Case "turkish" : NameTurkish = value : Return
             End Select
+            NameEnglish = value
         End Set
     End Property
     ''' <summary>
