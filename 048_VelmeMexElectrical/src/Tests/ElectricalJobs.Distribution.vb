@@ -20,6 +20,20 @@ Namespace Tests
             Assert.AreEqual(60.0, t.B, 0.001)
         End Sub
 
+        ''' <summary>A current below a group's smallest rating gets the smallest device, not the largest.</summary>
+        <TestMethod()> Public Sub GroupGivesItsSmallestDeviceBelowItsRatings()
+            Dim group = Characteristics.SharedLib.Groups.First(Function(g) g.DeviceType = CharacteristicsGroup.DeviceTypes.MCB_Curve_B)
+            Assert.AreEqual(group.Devices(0).In, group.GetDevice(group.Devices(0).In / 2).In)
+        End Sub
+
+        ''' <summary>The adiabatic factor k of a copper conductor is 115 under PVC and 143 under XLPE (IEC 60364-5-54).</summary>
+        <TestMethod()> Public Sub CableTypeAdiabaticFactorFollowsItsInsulation()
+            Dim type As New CableType With {.Insulation = CableInsulation.PVC}
+            Assert.AreEqual(115.0, type.k)
+            type.Insulation = CableInsulation.XLPE
+            Assert.AreEqual(143.0, type.k)
+        End Sub
+
         ''' <summary>Each tab of the tripping-curve form shows its own panel only.</summary>
         <TestMethod()> Public Sub TrippingCurveTabShowsItsPanel()
             Dim project As New ElectricalProject("Job curves", ElectricalStandard.IEC60364, "")
