@@ -29,6 +29,16 @@ Namespace Tests
             Assert.AreEqual("Sockets", circuit.Load.LoadTypeName)
         End Sub
 
+        ''' <summary>An undo reaching the Reports tab leaves its boards checked for the reports.</summary>
+        <TestMethod()> Public Sub ReportsUndoKeepsTheBoardsChecked()
+            Dim project As New ElectricalProject("Job reports undo", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Using pnl As New UI.pnlProjectOutput(project)
+                pnl.Action("afterundo")
+                Assert.IsTrue(VelmeMex.WindowsForms.Treeview.GetAllNodes(pnl.PanelsTree).Single(Function(n) n.Tag Is board).Checked)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
