@@ -425,7 +425,7 @@ Partial Public Class GroupingBS7671
                     ' value is the first permitted item for the current method. For example,
                     ' choosing D sets 70 and choosing E sets 31.
                     _InstallationMethodItemNo.Value = Me.InstallationMethod_Default_Item_No
-                Case "libcablepoles", "peseparateconductorcheck", "peseparateconductormanually"
+                Case "cablepoles", "peseparateconductorcheck", "peseparateconductormanually"
                     ' _Cable must hold a Cable at this point. DirectCast fails on any other type,
                     ' and a null _Cable fails on the member call.
                     DirectCast(_Cable, Cable).CalculateCable(True, False)
