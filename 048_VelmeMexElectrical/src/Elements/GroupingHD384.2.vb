@@ -492,7 +492,7 @@ Namespace Elements
                 ' matter. Pole and protective-conductor changes always recalculate. A library
                 ' cable change recalculates only when the cable is in manual mode.
                 Select Case PropertyName.ToLowerInvariant
-                    Case "libcablepoles",
+                    Case "cablepoles",
                          "peseparateconductorcheck",
                          "peseparateconductormanually"
                         ' _Cable is cast to Cable. If it holds another type this throws
