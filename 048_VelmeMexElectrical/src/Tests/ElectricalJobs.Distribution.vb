@@ -34,6 +34,26 @@ Namespace Tests
             Assert.AreEqual(143.0, type.k)
         End Sub
 
+        ''' <summary>
+        ''' A relay set to t1 = t2 = 1 s and t3 = 2 s is drawn with times that do not rise with current:
+        ''' its upper curve's first stage takes 2 s, as stage 2 does.
+        ''' </summary>
+        <TestMethod()> Public Sub RelayCurveStageTimesDoNotRiseWithCurrent()
+            Dim relay As New OvercurrentRelaySettings With {.t1 = 1, .t2 = 1, .t3 = 2}
+            Dim curve = relay.GetUpperCurve(CharacteristicDevice.CurvesTypes.Tripping)
+            Assert.AreEqual(2.0, curve(1).Y, 0.001)
+        End Sub
+
+        ''' <summary>The voltage drop totals of a board fed from an inverter's AC box start at that board.</summary>
+        <TestMethod(), Timeout(60000)> Public Sub BoardFedFromAnACBoxTotalsItsVoltageDrop()
+            Dim project As New ElectricalProject("Job AC box", ElectricalStandard.HD384, "")
+            Dim inverter As New Inverter(project.ElectricalSettings, Nothing, "INV1", "Inverter INV1")
+            Dim board As New Pinakas(project.ElectricalSettings, "Board", Nothing, "DB2")
+            board.SetParent(inverter.InternalPinakas)
+            board.CalculateLowVoltagePinakesDUTotal()
+            Assert.AreEqual(board.IncomerCable.DU, board.DUTotal)
+        End Sub
+
         ''' <summary>Each tab of the tripping-curve form shows its own panel only.</summary>
         <TestMethod()> Public Sub TrippingCurveTabShowsItsPanel()
             Dim project As New ElectricalProject("Job curves", ElectricalStandard.IEC60364, "")
