@@ -97,17 +97,16 @@ Namespace Drawings
 
         ''' <summary>
         ''' For example, with NodeBoxWidth 40 and HorizontalClearance 5, a leaf is 50 wide, and a
-        ''' node with three leaf children is 150 wide. A single child's own subtree width is not
-        ''' counted.
+        ''' node with three leaf children is 150 wide. A single child takes its own subtree's width.
         ''' </summary>
         Public Function GetAreaWidth() As Double
             Dim nodeText = Me.Text
-            'if the node has only one child (or none at all), then display one naked box.
-            If Children.Count < 2 Then
+            'if the node has no children, then display one naked box.
+            If Children.Count = 0 Then
                 Return SketchParameters.NodeBoxWidth + SketchParameters.HorizontalClearance * 2
             End If
 
-            'When there are multiple children, we simply ask from each child its area width
+            'Otherwise we simply ask from each child its area width
             'and then "smack" these areas horizontally together.
             Return Me.Children.Cast(Of TreeNodeSketch(Of T)).Sum(Function(c) c.GetAreaWidth())
 
