@@ -44,6 +44,8 @@ Namespace Products.Heating.Sketches
     ''' </summary>
     Public Class Util
 
+        Private Shared _blackArrowCursor As System.Windows.Forms.Cursor
+
         ''' <summary>
         ''' Replaces the control's contents with the model's figures and port arrows, then zooms to
         ''' fit. extraParameters is read only for radiators.
@@ -59,8 +61,13 @@ Namespace Products.Heating.Sketches
             vd.ActiveDocument.Model.Entities.RemoveAll()
             vd.BringToFront()
 
-            ' The arrow cursor is created and set again on every call.
-            vd.SetCustomMousePointer(New System.Windows.Forms.Cursor(Imaging.Utils.GetIcon("cursors\black_arrow.png").ToBitmap().GetHicon()))
+            ' The arrow cursor is created on the first call and set again on every call.
+            If _blackArrowCursor Is Nothing Then
+                Using bmp = Imaging.Utils.GetIcon("cursors\black_arrow.png").ToBitmap()
+                    _blackArrowCursor = New System.Windows.Forms.Cursor(bmp.GetHicon())
+                End Using
+            End If
+            vd.SetCustomMousePointer(_blackArrowCursor)
 
             ' ElseIf takes only the first matching branch. A model type that derives from an
             ' earlier-listed type would be drawn by that earlier branch.
