@@ -1,0 +1,43 @@
+Imports VectorDraw.Professional.vdFigures
+Imports Microsoft.VisualStudio.TestTools.UnitTesting
+Imports Test = Microsoft.VisualStudio.TestTools.UnitTesting
+
+Namespace Drawings.Tests
+<Test.TestClass()>
+Public Class ChartTests
+
+    ''' <summary>
+    ''' A pie chart has a legend but no axes, which Draw allows.
+    ''' </summary>
+    <Test.TestMethod>
+    Public Sub PieChartAllFiguresWithoutAxes()
+        Dim chart As New Charts.PieChart("Pie")
+        Assert.AreEqual(0, chart.AllFigures.Count)
+    End Sub
+
+    ''' <summary>
+    ''' From 5 to 30 the grid goes on into the next decade: lines at 20 and 30.
+    ''' </summary>
+    <Test.TestMethod>
+    Public Sub LogAxesGridReachesNextDecade()
+        Dim axes As New Charts.LogAxes(nXMin:=5, nXMax:=30, nYMin:=1, nYMax:=10)
+        axes.Draw(New Document())
+        Dim xs = axes.FiguresGroup.FigureObjects.OfType(Of vdLine).
+            Where(Function(l) l.StartPoint.x = l.EndPoint.x).Select(Function(l) l.StartPoint.x).ToList
+        Assert.IsTrue(xs.Any(Function(x) System.Math.Abs(x - axes.TransformX(20)) < 0.000001))
+        Assert.IsTrue(xs.Any(Function(x) System.Math.Abs(x - axes.TransformX(30)) < 0.000001))
+    End Sub
+
+    <Test.TestMethod>
+    Public Sub RemoveFigureRecursiveTwoLevelsDown()
+        Dim root As New FiguresGroup("root"), child As New FiguresGroup("child"), grandchild As New FiguresGroup("grandchild")
+        Dim line As New vdLine()
+        grandchild.AddFigure(line)
+        child.AddSubGroup(grandchild)
+        root.AddSubGroup(child)
+        Assert.IsTrue(root.RemoveFigureRecursive(line))
+        Assert.AreEqual(0, root.FigureObjects.Count)
+    End Sub
+
+End Class
+End Namespace
