@@ -201,12 +201,12 @@ continue_while:
             End If
         End Function
         ''' <summary>
-        ''' A leaf or a node with one child counts as one box plus two clearances, which is 5 with
-        ''' the defaults. Wider nodes add up their children's widths.
+        ''' A leaf counts as one box plus two clearances, which is 5 with the defaults. Other nodes
+        ''' add up their children's widths.
         ''' </summary>
         Public Function GetAreaWidth() As Double
             Dim f_name = Text
-            If Me.Children.Count < 2 Then
+            If Me.Children.Count = 0 Then
                 Return SketchParameters.NodeBoxWidth + SketchParameters.HorizontalClearance * 2.0
             Else
                 Return Me.Children.Cast(Of TreeNodeSketchRiserView(Of T)).Sum(Function(c) c.GetAreaWidth())
