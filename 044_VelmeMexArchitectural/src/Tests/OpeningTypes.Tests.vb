@@ -49,5 +49,17 @@ Namespace Tests
     Assert.IsFalse(n1 <> n2)
   End Sub
 
+  <TestMethod()> Public Sub BrowseSimpleOpenTypes_CloseBox_TakesBackAddedType()
+    ' The close box ends the dialog without OK, so a type added in it leaves the building again.
+    Dim n = bld.OpeningTypes.Count
+    Using f As New UI.ConstructionTypes.frmBrowseSimpleOpenTypes(bld.OpeningTypes, bld.OpeningTypes.First, bld.OpeningTypesUsages, bld.Units, "English")
+      f.Show()
+      f.ButtonAdd.PerformClick()
+      Assert.AreEqual(n + 1, bld.OpeningTypes.Count)
+      f.Close()
+    End Using
+    Assert.AreEqual(n, bld.OpeningTypes.Count)
+  End Sub
+
 End Class
 End Namespace
