@@ -35,5 +35,13 @@ Namespace Tests
     Assert.AreEqual("M1, B1, H1", String.Join(", ", library.GetCategoryMaterials(masonry, True).Select(Function(m) m.Code)))
   End Sub
 
+  <TestMethod()> Public Sub BrowseSimpleConTypes_SelectedTypeNotListed_SelectsNothing()
+    ' A type the building does not hold is not in the dialog's list, so no type is selected.
+    Dim t As New ConstructionType With {.Code = "X1", .ElementType = ConstructionType.ElementTypes.Walls}
+    Using f As New UI.ConstructionTypes.frmBrowseSimpleConTypes(bld.ConstructionTypes, t, bld.ConstructionTypesUsages, bld.Units, "English")
+      Assert.IsNull(f.SelectedConstructionType)
+    End Using
+  End Sub
+
 End Class
 End Namespace
