@@ -463,7 +463,8 @@ Public Class ColumnTool
                 ' The length is set to the default type's thickness. A centre-placed column takes
                 ' its width from that thickness, so both sides become equal. The control is then
                 ' updated to show the new value.
-                _Building.ToolSettings.ColumnLength = _Building.DefaultValues.ColumnConstructionType.Thickness
+                If ConstructionType Is Nothing Then Return
+                _Building.ToolSettings.ColumnLength = ConstructionType.Thickness
                 numColumnLength.Value = _Building.ToolSettings.ColumnLength
                 RaiseEvent UpdateVisualisedToolset(numColumnLength, False)
 
@@ -572,11 +573,12 @@ Public Class ColumnTool
         Dim cs As New ColumnSnapper(_Building, document.ActiveLayOut.PixelSize * 15)
         cs.ApplySnaps(document, _perimeterPoints, fromP)
 
-        ' The outline closes only when the clicked point lies within 0.001 of the first recorded
-        ' point in 2D. The closing click itself is not added, so the first point is not repeated
+        ' The outline closes only when at least three points are recorded and the clicked point
+        ' lies within 0.001 of the first recorded point in 2D. A click on the first point of a
+        ' shorter outline is ignored. The closing click itself is not added, so the first point is not repeated
         ' in the polyline. With no points recorded yet, Any is false and the click always starts a
         ' new outline.
-        If _perimeterPoints.Any AndAlso (_perimeterPoints.First().Equals2D(fromP, 0.001)) Then 'can close
+        If _perimeterPoints.Count >= 3 AndAlso (_perimeterPoints.First().Equals2D(fromP, 0.001)) Then 'can close
             Dim fromPoint As New ColumnPoint(fromP)
             Dim command As ArchElementCommand = fromPoint.CreateColumnFromPerimeterPolyline(_Building, New Geometry.Polyline(True, _perimeterPoints.ToArray()))
             Dim cu As New ColumnUpdater(_Building)
@@ -588,7 +590,7 @@ Public Class ColumnTool
             ' Emptying the list after a column is created makes the next click start a fresh
             ' outline rather than extend the closed one.
             _perimeterPoints.Clear()
-        Else
+        ElseIf Not (_perimeterPoints.Any AndAlso _perimeterPoints.First().Equals2D(fromP, 0.001)) Then
             _perimeterPoints.Add(fromP)
         End If
     End Sub
@@ -748,8 +750,8 @@ Public Class ColumnTool
             .EditorType = EditorTypes.NumericUpDown
             .NumericIncrement = 0.1D
             .AllowEdit = True
-            ' Height uses the same range, step and format as elevation.
-            .NumericMinValue = -100
+            ' Height uses the same maximum, step and format as elevation, but cannot be negative.
+            .NumericMinValue = 0
             .NumericMaxValue = 100
             .Format = "N2"
         End With
