@@ -341,7 +341,7 @@ Public Class RoofTool
         ' A roof type or skylight toggle switches the handler, so input in progress is reset and
         ' the new handler activated. RoofState is enabled only for skeleton roofs, and the
         ' same-slope button is shown only for double roofs.
-        If toolkey.Contains("RoofType") OrElse toolkey = "AddSkylight" Then
+        If toolkey.Contains("RoofType") OrElse toolkey = "AddRoofSkylight" Then
             Dim roofstateTool = _toolset.GetTool("RoofState")
             roofstateTool.Enabled = _toolset.RoofType = "Skeleton"
             RaiseEvent UpdateVisualisedToolset(roofstateTool, False)
@@ -452,16 +452,17 @@ Public Class RoofTool
 
     Function PropertyGridButtonClicked(propertyPath As String, roof As Roof) As List(Of UndoableChange)
         If propertyPath = "NoOfFaces" Then
-            Dim editFacesForm = New frmEditRoofFaces(roof, building)
-            Dim res = editFacesForm.ShowDialog()
-            ' Cancel records nothing. Any other dialog result applies the edited faces.
-            If res = Windows.Forms.DialogResult.Cancel Then Return New List(Of UndoableChange)
+            Using editFacesForm As New frmEditRoofFaces(roof, building)
+                Dim res = editFacesForm.ShowDialog()
+                ' Cancel records nothing. Any other dialog result applies the edited faces.
+                If res = Windows.Forms.DialogResult.Cancel Then Return New List(Of UndoableChange)
 
-            Dim changes As List(Of UndoableChange) = (From ch As UndoableChange In {
-                New UndoableChange(roof, "Faces", editFacesForm.ModifiedFaces),
-              New UndoableChange(roof, "Name", roof.Name)
-            }).ToList
-            Return changes
+                Dim changes As List(Of UndoableChange) = (From ch As UndoableChange In {
+                    New UndoableChange(roof, "Faces", editFacesForm.ModifiedFaces),
+                  New UndoableChange(roof, "Name", roof.Name)
+                }).ToList
+                Return changes
+            End Using
         Else
             Return New List(Of UndoableChange)
         End If
