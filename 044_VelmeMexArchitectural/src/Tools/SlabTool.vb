@@ -563,6 +563,7 @@ Namespace Tools
         End Function
 
         Private Function TestContactWithSlabLine(currentPoint As aPoint, offset As Double) As Boolean
+            Dim found = False
             For Each s In Building.GetSlabs(Building.ActiveFloor)
                 ' The current point is projected onto every outline segment and then onto every
                 ' ground-contact segment. The last segment within range wins. OnWallLine records
@@ -573,6 +574,7 @@ Namespace Tools
                         currentPoint.X = p.X
                         currentPoint.Y = p.Y
                         currentPoint.OnWallLine = "left"
+                        found = True
                         currentPoint.TopMostElement = s
                     End If
                 Next
@@ -583,12 +585,13 @@ Namespace Tools
                             currentPoint.X = p.X
                             currentPoint.Y = p.Y
                             currentPoint.OnWallLine = "right"
+                            found = True
                             currentPoint.TopMostElement = s
                         End If
                     Next
                 Next
             Next
-            Return False
+            Return found
         End Function
 #End Region
 
@@ -693,6 +696,7 @@ Namespace Tools
                 ' drawn points and no command is raised.
                 Dim frm As New frmSlabOverlaps(LastAddedSlab, overlaps, frmSlabOverlaps.SlabOverlapActions.MoveUpDown, Application.Current.Language)
                 Dim overlapAction As frmSlabOverlaps.SlabOverlapActions = frm.ShowDialog
+                frm.Dispose()
                 If overlapAction = frmSlabOverlaps.SlabOverlapActions.CancelSlab Then
                     _Points.Clear() : Reset() : Exit Sub
                 End If
