@@ -324,7 +324,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
     Private Sub cmDistance_EnterPressed()
         If _lChangeByCode Then Exit Sub
         If _Points.Count > 0 Then
-            If IsNumeric(_ContextMenu.Items("cmnuDistance").Text) Then
+            If IsNumeric(_ContextMenu.Items("cmnuDistance").Text) AndAlso IsNumeric(_ContextMenu.Items("cmnuAngle").Text) Then
                 Dim Pt As VelmeMex.Geometry.Point = _Points(_Points.Count - 1).Polar(Angle.DToR(_ContextMenu.Items("cmnuAngle").Text), CDbl(_ContextMenu.Items("cmnuDistance").Text))
                 _lChangeByCode = True
                 _ContextMenu.Items("cmnuXY").Text = Pt.X.ToString("N3") + ", " + Pt.Y.ToString("N3")
@@ -369,7 +369,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
     Private Sub cmAngle_EnterPressed()
         If _lChangeByCode Then Exit Sub
         If _Points.Count > 0 Then
-            If IsNumeric(_ContextMenu.Items("cmnuAngle").Text) Then
+            If IsNumeric(_ContextMenu.Items("cmnuAngle").Text) AndAlso IsNumeric(_ContextMenu.Items("cmnuDistance").Text) Then
                 Dim Pt As VelmeMex.Geometry.Point = _Points(_Points.Count - 1).Polar(Angle.DToR(_ContextMenu.Items("cmnuAngle").Text), CDbl(_ContextMenu.Items("cmnuDistance").Text))
                 _lChangeByCode = True
                 _ContextMenu.Items("cmnuXY").Text = Pt.X.ToString("N3") + ", " + Pt.Y.ToString("N3")
