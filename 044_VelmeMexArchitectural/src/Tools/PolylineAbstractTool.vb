@@ -302,7 +302,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
                 Dim dAngle As Double = Angle.DToR(_ContextMenu.Items("cmnuAngle").Text)
                 Dim ptXY As VectorDraw.Geometry.gPoint = _Points(_Points.Count - 1).TogPoint.Polar(dAngle, CDbl(NewText))
                 _lChangeByCode = True
-                _ContextMenu.Items("cmnuXY").Text = ptXY.x.ToString("N3") + ", " + ptXY.y.ToString("N3")
+                _ContextMenu.Items("cmnuXY").Text = ptXY.x.ToString("F3") + ", " + ptXY.y.ToString("F3")
                 ' Overwriting OrthoPoint makes GetCurrentPoint return the typed point, so the
                 ' preview follows the typed values instead of the mouse.
                 _vd.ActiveDocument.ActionLayout.ActiveAction.OrthoPoint = ptXY
@@ -327,7 +327,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
             If IsNumeric(_ContextMenu.Items("cmnuDistance").Text) AndAlso IsNumeric(_ContextMenu.Items("cmnuAngle").Text) Then
                 Dim Pt As VelmeMex.Geometry.Point = _Points(_Points.Count - 1).Polar(Angle.DToR(_ContextMenu.Items("cmnuAngle").Text), CDbl(_ContextMenu.Items("cmnuDistance").Text))
                 _lChangeByCode = True
-                _ContextMenu.Items("cmnuXY").Text = Pt.X.ToString("N3") + ", " + Pt.Y.ToString("N3")
+                _ContextMenu.Items("cmnuXY").Text = Pt.X.ToString("F3") + ", " + Pt.Y.ToString("F3")
                 _lChangeByCode = False
                 _Points.Add(New aPoint(Pt, Nothing, aPoint.PointType.Undefined, -1, Nothing))
                 ' Closing needs at least three points, so a second point typed back onto the first
@@ -351,7 +351,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
                 Dim dAngle As Double = Angle.DToR(NewText)
                 Dim ptXY As VectorDraw.Geometry.gPoint = _Points(_Points.Count - 1).TogPoint.Polar(dAngle, CDbl(_ContextMenu.Items("cmnuDistance").Text))
                 _lChangeByCode = True
-                _ContextMenu.Items("cmnuXY").Text = ptXY.x.ToString("N3") + ", " + ptXY.y.ToString("N3")
+                _ContextMenu.Items("cmnuXY").Text = ptXY.x.ToString("F3") + ", " + ptXY.y.ToString("F3")
                 _vd.ActiveDocument.ActionLayout.ActiveAction.OrthoPoint = ptXY
 
                 document.Redraw(True)
@@ -372,7 +372,7 @@ Public MustInherit Class PolylineAbstractTool : Implements ITool
             If IsNumeric(_ContextMenu.Items("cmnuAngle").Text) AndAlso IsNumeric(_ContextMenu.Items("cmnuDistance").Text) Then
                 Dim Pt As VelmeMex.Geometry.Point = _Points(_Points.Count - 1).Polar(Angle.DToR(_ContextMenu.Items("cmnuAngle").Text), CDbl(_ContextMenu.Items("cmnuDistance").Text))
                 _lChangeByCode = True
-                _ContextMenu.Items("cmnuXY").Text = Pt.X.ToString("N3") + ", " + Pt.Y.ToString("N3")
+                _ContextMenu.Items("cmnuXY").Text = Pt.X.ToString("F3") + ", " + Pt.Y.ToString("F3")
                 _lChangeByCode = False
                 _Points.Add(New aPoint(Pt, Nothing, aPoint.PointType.Undefined, -1, Nothing))
                 If _Points.Count > 2 Then
