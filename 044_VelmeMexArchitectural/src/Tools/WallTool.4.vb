@@ -346,7 +346,7 @@ Namespace Tools
                     ' Guarded so that echoing the result into X,Y does not re-enter
                     ' XY_TextChanged.
                     _ChangeByCode = True
-                    _CMXY.Text = pt.X.ToString("N3") & ", " & pt.Y.ToString("N3")
+                    _CMXY.Text = pt.X.ToString("F3") & ", " & pt.Y.ToString("F3")
                     _ChangeByCode = False
                     _Points.Add(New aPoint(pt))
                     AddWall()
@@ -373,7 +373,7 @@ Namespace Tools
                 If IsNumeric(_CMAngle.Text) AndAlso IsNumeric(_CMDist.Text) Then
                     Dim pt As Point = _Points(0).Polar(Angle.DToR(CType(_CMAngle.Text, Double), False), CType(_CMDist.Text, Double))
                     _ChangeByCode = True
-                    _CMXY.Text = pt.X.ToString("N3") & ", " & pt.Y.ToString("N3")
+                    _CMXY.Text = pt.X.ToString("F3") & ", " & pt.Y.ToString("F3")
                     _ChangeByCode = False
                     _Points.Add(New aPoint(pt))
                     AddWall()
