@@ -34,7 +34,7 @@ Partial Public Class WallTool
                 ' Raised before writing the text box, so the handlers fired by that write return
                 ' at once.
                 _ChangeByCode = True
-                _CMXY.Text = gp.x.ToString("N3") & ", " & gp.y.ToString("N3")
+                _CMXY.Text = gp.x.ToString("F3") & ", " & gp.y.ToString("F3")
                 _vd.BaseControl.ActiveDocument.ActionLayout.ActiveAction.OrthoPoint = gp
                 RedrawDocument("Context menu - angle changed")
 
@@ -60,7 +60,7 @@ Partial Public Class WallTool
                 Dim angl As Double = Angle.DToR(CDbl(_CMAngle.Text), False)
                 Dim gp As gPoint = _Points(0).TogPoint.Polar(angl, CDbl(sText))
                 _ChangeByCode = True
-                _CMXY.Text = gp.x.ToString("N3") & ", " & gp.y.ToString("N3")
+                _CMXY.Text = gp.x.ToString("F3") & ", " & gp.y.ToString("F3")
                 _vd.BaseControl.ActiveDocument.ActionLayout.ActiveAction.OrthoPoint = gp
                 RedrawDocument("Context menu - Distance changed")
 
