@@ -28,7 +28,7 @@ Partial Public Class WallTool
         If _ChangeByCode Then Exit Sub
 
         If _Points.Count = 1 Then
-            If IsNumeric(sText) Then
+            If IsNumeric(sText) AndAlso IsNumeric(_CMDist.Text) Then
                 Dim angl As Double = Angle.DToR(CDbl(sText), False)
                 Dim gp As gPoint = _Points(0).TogPoint.Polar(angl, CDbl(_CMDist.Text))
                 ' Raised before writing the text box, so the handlers fired by that write return
