@@ -121,7 +121,7 @@ Partial Public Class ArrowTool
             Dim displacementCommand = Mover.GetMovedPointCommand(previewElementsList,
                                                                  New aPoint(parameters.FromPoint),
                                                                  New aPoint(parameters.ToPoint))
-            displacementCommand.Execute(False)
+            If displacementCommand IsNot Nothing Then displacementCommand.Execute(False)
         End If
 
         ' The markers are added whether or not anything was moved, so the base point can show on
