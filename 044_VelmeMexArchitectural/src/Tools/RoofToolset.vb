@@ -105,8 +105,8 @@ Namespace Tools
 			' opening type, not a string.
 			Dim openingItems As IEnumerable(Of ComboboxItem) = From o In building.OpeningTypes Select New ComboboxItem(o, o.Description, "")
 			openingTypeCombo.Items.AddRange(openingItems)
-			' First throws if the building has no opening types.
-			openingTypeCombo.Value = building.OpeningTypes.First
+			' When the building has no opening types, no value is selected.
+			openingTypeCombo.Value = building.OpeningTypes.FirstOrDefault
 			group.Tools.Add(openingTypeCombo)
 
 			Return group
