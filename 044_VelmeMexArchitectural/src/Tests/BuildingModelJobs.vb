@@ -97,6 +97,15 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub ColumnFromPerimeter_FirstPointClickedTwice_AddsNoColumn()
+      ClickColumnTool()
+      VelmeMex.Tests.Abbreviations.ClickRibbonButton("ColumnCreateModeFromPerimeter")
+      Click(2, 2)
+      Click(2, 2)
+      Assert.AreEqual(0, bld.Elements.OfType(Of Column).Count)
+    End Sub
+
+    <TestMethod>
     Public Sub PolylineTool_RightClickOpensItsMenuAndAddsNoPoint()
       ClickTool("Polyline")
       Click({0.0, 0.0}, {5.0, 0.0}, {5.0, 4.0})
