@@ -106,6 +106,18 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub SlabToolset_WithoutGlazedOpeningTypes_IsBuilt()
+      For Each o In bld.OpeningTypes.Where(Function(t) t.HasGlassPane).ToList
+        bld.OpeningTypes.Remove(o)
+      Next
+      Try
+        Assert.IsNotNull(New Tools.SlabToolset(bld))
+      Finally
+        ClearBuilding()
+      End Try
+    End Sub
+
+    <TestMethod>
     Public Sub PolylineTool_RightClickOpensItsMenuAndAddsNoPoint()
       ClickTool("Polyline")
       Click({0.0, 0.0}, {5.0, 0.0}, {5.0, 4.0})
