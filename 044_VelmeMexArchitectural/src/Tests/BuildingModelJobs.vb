@@ -118,6 +118,14 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub ImportOfAMissingFile_LeavesTheBuildingAsItWas()
+      DrawBoxOfWalls()
+      Dim missing = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString & ".heatingproj")
+      Assert.ThrowsException(Of IO.FileNotFoundException)(Sub() Call New Tools.BuildingImporter(bld, Nothing).ImportFromFile(missing))
+      Assert.AreEqual(4, bld.Elements.OfType(Of Wall).Count)
+    End Sub
+
+    <TestMethod>
     Public Sub PolylineTool_RightClickOpensItsMenuAndAddsNoPoint()
       ClickTool("Polyline")
       Click({0.0, 0.0}, {5.0, 0.0}, {5.0, 4.0})
