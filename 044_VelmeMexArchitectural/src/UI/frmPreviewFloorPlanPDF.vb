@@ -209,7 +209,7 @@ Public Class frmPreviewFloorPlanPDF
             ' The second point is stored before the dialog opens, so both points exist when the
             ' distance is computed.
             Me._ClickedPoints.Add(New gPoint(action.OrthoPoint))
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            If frm.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso frm.Value > 0 AndAlso Me._ClickedPoints(0).Distance2D(Me._ClickedPoints(1)) > 0 Then
                 Dim startDistance As Double = Me._ClickedPoints(0).Distance2D(Me._ClickedPoints(1))
                 Dim targetDistance As Double = frm.Value
                 ' The measured distance is taken on the drawing as already scaled, so the ratio
