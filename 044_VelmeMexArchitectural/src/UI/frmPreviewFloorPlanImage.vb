@@ -257,8 +257,9 @@ Public Class frmPreviewFloorPlanImage
                 ' are in drawing units at the current scale.
                 Dim imageLength As Double = _ClickedPoints.First.Distance2D(p)
                 Dim userLength As Double = frmDist.Value
-                If imageLength = 0 Then
+                If imageLength = 0 OrElse userLength = 0 Then
                     LabelNote.Text = ""
+                    frmDist.Dispose()
                     Exit Sub
                 End If
 
@@ -285,6 +286,7 @@ Public Class frmPreviewFloorPlanImage
                 ' from the same first point.
                 LabelNote.Text = ""
             End If
+            frmDist.Dispose()
 
         End If
 
