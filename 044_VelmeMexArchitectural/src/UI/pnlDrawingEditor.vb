@@ -796,7 +796,7 @@ Public Class pnlDrawingEditor
 
                         Select Case vdUtil.Documents.SaveDocumentWithDialog(f.FullDocument, suggestedFileName, _DefaultExportFolder, Filter, CType(9, VelmeMex.Drawings.Constants.AutoCADVersions), FullFileName)
                             Case DialogResult.OK
-                                If MsgBox(Strings.LocalizedString("Msg_CreatedSuccessfuly", vbCrLf & suggestedFileName & vbCrLf), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = vbYes Then
+                                If MsgBox(Strings.LocalizedString("Msg_CreatedSuccessfuly", vbCrLf & FullFileName & vbCrLf), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = vbYes Then
                                     Try
                                         Process.Start(FullFileName)
                                     Catch ex As Exception
@@ -826,7 +826,7 @@ Public Class pnlDrawingEditor
 
         Select Case vdUtil.Documents.SaveDocumentWithDialog(Document, suggestedFileName, _DefaultExportFolder, "", CType(9, VelmeMex.Drawings.Constants.AutoCADVersions), FullFileName)
             Case DialogResult.OK
-                MsgBox(Strings.LocalizedString("Msg_CreatedDWGSuccessfuly", vbCrLf & suggestedFileName & vbCrLf), MsgBoxStyle.Information)
+                MsgBox(Strings.LocalizedString("Msg_CreatedDWGSuccessfuly", vbCrLf & FullFileName & vbCrLf), MsgBoxStyle.Information)
 
             Case DialogResult.Abort
                 MsgBox(Strings.LocalizedString("UnknownErrorCreate", vbCrLf & suggestedFileName & vbCrLf), MsgBoxStyle.Critical)
