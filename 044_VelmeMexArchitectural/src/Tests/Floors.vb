@@ -74,6 +74,24 @@ Public Class Floors
         Assert.AreEqual(SimpleLocalization.L("Floor 3", "Όροφος 3"), Abbreviations.bld.ActiveFloor.Name)
     End Sub
 
+    <TestMethod()>
+    Public Sub NewFloorName_ElevenTakesTh()
+        VelmeMex.Tests.Abbreviations.Reset()
+        VelmeMex.Tests.Abbreviations.frm.ClickBuildingModelRibbonTab()
+        Abbreviations.bld.ActiveFloor.Name = "10th Floor"
+        VelmeMex.Tests.Abbreviations.frm.ClickRibbonButton("AddFloor")
+        Assert.AreEqual(SimpleLocalization.L("11th Floor", "11ος Όροφος"), Abbreviations.bld.ActiveFloor.Name)
+    End Sub
+
+    <TestMethod()>
+    Public Sub EditFloor_NetHeightChangeEnablesOK()
+        VelmeMex.Tests.Abbreviations.Reset()
+        Using f As New Architectural.UI.frmGetFloorProperties(Abbreviations.bld, Abbreviations.bld.ActiveFloor)
+            f.nmNetHeight.Value += 0.1D
+            Assert.IsTrue(f.OK_Button.Enabled)
+        End Using
+    End Sub
+
 
     <TestMethod()>
     <Ignore("TODO. Πρέπει να προσομοιώσω πιο αληθινά την αλλαγή τιμής στο PropertyGrid και να μην τρέχω κατευθείαν την ProcessValueChanged")>
