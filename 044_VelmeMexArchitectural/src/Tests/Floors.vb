@@ -101,5 +101,16 @@ Public Class Floors
         Dim h = Abbreviations.bld.ActiveFloor.Height
     End Sub
 
+    <TestMethod()>
+    Public Sub DrawingPreviewListsItsWarningsInTheValueColumn()
+        ' An empty drawing is previewed with its warnings, each shown in the warnings grid's Value column.
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "floorplan-empty.dwg")
+        Dim doc As New VectorDraw.Professional.vdObjects.vdDocument()
+        doc.SaveAs(file)
+        Using frm As New UI.frmPreviewFloorPlanDrawing(New Elements.FloorPlan(file, Abbreviations.bld.ActiveFloor))
+            Assert.AreEqual(frm.Warnings(0), frm.gridWarnings.Rows(0).Cells("Value").Value)
+        End Using
+    End Sub
+
 End Class
 End Namespace
