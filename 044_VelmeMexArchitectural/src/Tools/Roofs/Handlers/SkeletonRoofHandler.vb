@@ -95,16 +95,17 @@ Namespace Tools.Roofs.Handlers
         Private Sub BuildAndAddRoof()
             Dim roof = BuildRoof()
             If roof Is Nothing Then Exit Sub
-            Dim f = New frmEditRoofElevation(roof)
-            ' Under unit tests the dialog is never shown and the roof is always added. Outside
-            ' tests, cancelling the dialog discards the clicked points.
-            If Not TSystem.UnitTestsUtil.InUnitTests AndAlso
-                    f.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
-                Reset()
-            Else
-                roof.AddZ(f.GetExtraElevation())
-                AddRoof(roof)
-            End If
+            Using f = New frmEditRoofElevation(roof)
+                ' Under unit tests the dialog is never shown and the roof is always added. Outside
+                ' tests, cancelling the dialog discards the clicked points.
+                If Not TSystem.UnitTestsUtil.InUnitTests AndAlso
+                        f.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+                    Reset()
+                Else
+                    roof.AddZ(f.GetExtraElevation())
+                    AddRoof(roof)
+                End If
+            End Using
         End Sub
 
         Private Function BuildRoof() As Roof
