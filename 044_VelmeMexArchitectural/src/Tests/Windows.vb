@@ -303,6 +303,21 @@ Namespace Tests
             String.Join(Environment.NewLine, From tb As ThermalBridge In bld.Elements.OfType(Of ThermalBridge)() Select tb.ToLine.DebugStringN3).Trim)
         End Sub
 
+        ''' <summary>
+        ''' The window tool's gallery lists glazing types too, also once the types change.
+        ''' </summary>
+        <TestMethod()>
+        Public Sub GlazingTypeAdded_IsInTheWindowGallery()
+            Dim tool = ClickWindowTool()
+            Dim glazing As New OpeningType With {.Type = OpeningType.SubType.Glazing, .Code = "G1", .Name = "Glazing"}
+            bld.OpeningTypes.Add(glazing)
+            Try
+                Assert.IsTrue(tool.Gallery.Items.Any(Function(i) i.Tag Is glazing))
+            Finally
+                bld.OpeningTypes.Remove(glazing)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
