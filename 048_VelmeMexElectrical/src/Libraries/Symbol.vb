@@ -194,12 +194,12 @@ Namespace Libraries
         End Property
 
         ''' <summary>
-        ''' The getter narrows the stored value to Single with CSng and widens it back to Double. A
-        ''' weight set to 0.1 therefore reads back as about 0.10000000149, not 0.1.
+        ''' The getter returns the stored value as a Double without narrowing it. A
+        ''' weight set to 0.1 therefore reads back as 0.1.
         ''' </summary>
         Public Property Weight() As Double
             Get
-                Return CSng(_Weight.Value)
+                Return _Weight.Value
             End Get
             Set(ByVal Value As Double)
                 _Weight.Value = Value
@@ -586,8 +586,8 @@ Namespace Libraries
             End Get
             Set(ByVal Value As String)
 
-                ' The setter has no Case Else. For an unlisted language the value is stored
-                ' nowhere, and a later read returns NameEnglish instead.
+                ' Any language not listed here stores the value in NameEnglish, matching the
+                ' getter's fallback.
                 Select Case Application.Current.Language.ToLowerInvariant
                     Case "greek" : NameGreek = Value
                     Case "czech" : NameCzech = Value
@@ -610,6 +610,7 @@ Namespace Libraries
                     Case "spanish" : NameSpanish = Value
                     Case "swedish" : NameSwedish = Value
                     Case "turkish" : NameTurkish = Value
+                    Case Else : NameEnglish = Value
                 End Select
 
             End Set
