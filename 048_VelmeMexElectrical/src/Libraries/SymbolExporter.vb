@@ -100,7 +100,7 @@ Public Class SymbolExporter
         ' Names are matched exactly and case-sensitively, so only a property spelled "guid" is
         ' excluded.
         Dim excludedPropertyNames As New List(Of String) From {"guid", "Group", "BlockName", "BlockFullPath", "ResourceFile"}
-        Return b.GetType.GetProperties.Where(Function(p) Not excludedPropertyNames.Contains(p.Name)).Where(Function(p) KeepName(p.Name)).Select(Function(p) $"{p.Name}={p.GetValue(b).ToString}").ToList
+        Return b.GetType.GetProperties.Where(Function(p) Not excludedPropertyNames.Contains(p.Name)).Where(Function(p) KeepName(p.Name)).Select(Function(p) $"{p.Name}={p.GetValue(b)?.ToString}").ToList
     End Function
 
     ''' <summary>
