@@ -91,9 +91,9 @@ End Property
             s.Add(Enumerations.SymbolCategory.Light_General, SimpleLocalization.L("General Lighting", "Φωτισμός γενικά"))     'Φωτιστικά
             s.Add(Enumerations.SymbolCategory.Light_LED, SimpleLocalization.L("LED Lighting", "Φωτισμός LED"))
 
-            ' WeakCurrents gets a fixed literal rather than a SimpleLocalization.L call, so its
-            ' text is the same in every language and equals its TagPrefix "COM".
-            s.Add(Enumerations.SymbolCategory.WeakCurrents, "COM")
+            ' WeakCurrents gets a SimpleLocalization.L call like the other categories, so its
+            ' text follows the active language.
+            s.Add(Enumerations.SymbolCategory.WeakCurrents, SimpleLocalization.L("Weak Currents", "Ασθενή Ρεύματα"))
             s.Add(Enumerations.SymbolCategory.Weak_AlarmControl, SimpleLocalization.L("Alarm control", "Έλεγχος συναγερμού"))
             s.Add(Enumerations.SymbolCategory.Weak_AntennasAndReceivers, SimpleLocalization.L("Antennas-Receivers", "Κεραίες-Δέκτες"))
             s.Add(Enumerations.SymbolCategory.Weak_Clocks, SimpleLocalization.L("Clocks", "Ρολόγια"))
