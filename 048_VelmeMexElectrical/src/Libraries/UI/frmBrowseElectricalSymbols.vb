@@ -165,7 +165,9 @@ Public Class frmBrowseElectricalSymbols
         End If
         Dim SymbolImage As Image = Nothing
         If File.Exists(SymbolImageFile) Then
-            SymbolImage = Image.FromFile(SymbolImageFile)
+            Using LoadedImage As Image = Image.FromFile(SymbolImageFile)
+                SymbolImage = New Bitmap(LoadedImage)
+            End Using
         Else
             ' Small previews are 50x50, or 70x50 for Pinakes groups. The large size of 180x180
             ' overrides both.
@@ -264,10 +266,14 @@ Public Class frmBrowseElectricalSymbols
 
     Private Sub DBGridFavorites_InitializeRow(ByVal sender As Object, ByVal e As InitializeRowEventArgs) Handles DBGridFavorites.InitializeRow
         Dim Favorite As VelmeMex.Libraries.Favorite(Of Symbol) = DirectCast(e.Row.ListObject, VelmeMex.Libraries.Favorite(Of Symbol))
-        If Not Favorite.Reference Is Nothing Then
+        If Not Favorite Is Nothing AndAlso Not Favorite.Reference Is Nothing Then
             ' The grid uses the small image and the symbol buttons use the large one, so each has
             ' its own cache file.
+            Dim OldImage As Image = TryCast(e.Row.Cells("UNBOUND_Image").Value, Image)
             e.Row.Cells("UNBOUND_Image").Value = GetSymbolImage(Favorite.Reference, False)
+            If Not OldImage Is Nothing Then
+                OldImage.Dispose()
+            End If
         End If
     End Sub
 
