@@ -70,6 +70,9 @@ Public Class frmSelectPPCSupply
         Get
             ' Returns the supply behind the active row. AfterRowActivate moves activation off a
             ' group-by row onto its first child whenever that group has one.
+            If GridSupplies.ActiveRow Is Nothing Then
+                Return Nothing
+            End If
             Return CType(GridSupplies.ActiveRow.ListObject, PPCSupply)
         End Get
     End Property
