@@ -319,6 +319,17 @@ Partial Public Class pnlLibElectricians
         ' The node is removed directly instead of rebuilding the tree. This relies on the selected
         ' node being the deleted electrician's E node, since Delete is enabled only for "E" nodes.
         MyTree.SelectedNode.Remove()
+
+        'Change default icon by code (without reloading).
+        For Each aNode As TreeNode In MyTree.Nodes(0).Nodes
+            If aNode.Tag.Equals(LibUser.DefaultElectrician) Then
+                aNode.ImageKey = "DefaultElectrician"
+                aNode.SelectedImageKey = "DefaultElectrician"
+            Else
+                aNode.ImageKey = "Electrician"
+                aNode.SelectedImageKey = "Electrician"
+            End If
+        Next aNode
     End Sub
 
     Private Sub SetDefaultElectrician()
