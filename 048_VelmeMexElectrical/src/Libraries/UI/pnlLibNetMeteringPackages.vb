@@ -143,7 +143,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
             gMode = GridMode.SelectionWithMultipleSelection
         End If
 
-        _xGridPackages = New XGrid(GridPackages, GridMode.SelectionWithMultipleSelection, Application.Current.Language, _Controls.Translations, "ElectricalInstallations\" & Name, GridPackagesVisibleColumns)
+        _xGridPackages = New XGrid(GridPackages, gMode, Application.Current.Language, _Controls.Translations, "ElectricalInstallations\" & Name, GridPackagesVisibleColumns)
         _xGridPackages.SetInitiateGridMethod(AddressOf InitiateGrid)
         Dim Lbl As System.Windows.Forms.Label = VelmeMex.Applications.WindowsForms.Controls.AddCaptionLabel(L("PV panel indicative image", "Ενδεικτική εικόνα Φ/Β πανέλου"), SplitTwoImages.Panel1, picImage1)
         Lbl.Font = New Drawing.Font(Lbl.Font, FontStyle.Bold)
