@@ -359,7 +359,7 @@ Partial Public Class pnlLibSwitchgearMaterials
                          "SubCategory.Name"})
         If Not Me.IsSeldevo Then mylist.Add("Image")
         For Each m As Material.Manufacturers In Me.GetManufacturerNames()
-            mylist.Add(m.ToString & "Image")
+            If Not Me.CanEdit Then mylist.Add(m.ToString & "Image")
         Next
         If (Me.CanEdit) Then mylist.AddRange(Me.GetManufacturerNames.Select(Function(m As Material.Manufacturers) String.Format("{0}Image", m)))
         mylist.AddRange({"Standards",
