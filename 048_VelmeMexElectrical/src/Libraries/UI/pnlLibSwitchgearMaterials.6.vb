@@ -81,10 +81,10 @@ Partial Public Class pnlLibSwitchgearMaterials
 
         If GridDetails.ActiveCell IsNot Nothing Then
             ' The search prefers the row's "<Company>ProductNo" value over the material code.
-            Url = GridDetails.ActiveCell.Row.Cells(Company & "ProductNo").Value.ToString()
+            Url = Uri.EscapeDataString(GridDetails.ActiveCell.Row.Cells(Company & "ProductNo").Value.ToString()).Replace("%20", " ")
 
             If Url = "" Then
-                Url = String.Format("{0}+{1}", _ActiveMaterial.Code, Company)
+                Url = String.Format("{0}+{1}", Uri.EscapeDataString(_ActiveMaterial.Code).Replace("%20", " "), Company)
             Else
                 ' A product number is quoted as an exact phrase; "AB 12" becomes "%22AB 12%22".
                 Url = String.Format("%22{0}%22", Url)
@@ -110,7 +110,7 @@ Partial Public Class pnlLibSwitchgearMaterials
             End Select
         Else
             ' With no active cell there is no product number, so the code and company are used.
-            Return "http://www.google.com/search?q=" & _ActiveMaterial.Code & "+" & Company & "+pdf+product+datasheet"
+            Return "http://www.google.com/search?q=" & Uri.EscapeDataString(_ActiveMaterial.Code) & "+" & Company & "+pdf+product+datasheet"
         End If
     End Function
 
@@ -119,7 +119,7 @@ Partial Public Class pnlLibSwitchgearMaterials
         UpdateImages(Material)
 
         ' Only the first detail's block is drawn, and "-" is passed when it has none. With no
-        ' details, the dimensional drawing is left unchanged.
+        ' details, "-" is passed as well.
         If Material.MaterialDetails.Count > 0 Then
             Dim Block As Symbol = Material.MaterialDetails(0).DimensionBlock
             If Block IsNot Nothing Then
@@ -127,6 +127,8 @@ Partial Public Class pnlLibSwitchgearMaterials
             Else
                 UpdateVDDimensionalDrawing("-")
             End If
+        Else
+            UpdateVDDimensionalDrawing("-")
         End If
 
     End Sub
