@@ -251,9 +251,10 @@ Public Class pnlLibYDKEPersonnel_OLD
                 Dim imagePath As String = VelmeMex.Applications.WindowsForms.Dialogs.SelectFile("Επιλογή φωτογραφίας ηλεκτρολόγου",
                                                                                               Application.Current.Folders.MyDocumentsFolder,
                                                                                               "Images|*.bmp;*.png;*.gif;*.jpg;*.jpeg")
+                If Not IO.File.Exists(imagePath) Then Exit Select
                 Dim ImageChange As UndoableChange
-                ' When the dialog gives back no existing file, the recorded change sets Image to
-                ' an empty string, as deletepicture does.
+                ' When the dialog gives back no existing file, nothing is recorded and the current
+                ' picture stays.
                 If IO.File.Exists(imagePath) Then
                     Dim resizedImagePath As String = GetResizedImagePath(imagePath)
                     ' The new value is the Base64 text of the resized temp copy, not of the
@@ -279,9 +280,12 @@ Public Class pnlLibYDKEPersonnel_OLD
                 If clipboardImage IsNot Nothing Then
                     ' Clipboard images are resized to 400 by 300 before being written to a
                     ' temporary file.
-                    clipboardImage = Imaging.Utils.Resize(clipboardImage, 400, 300)
+                    Dim resizedClipboardImage As Image = Imaging.Utils.Resize(clipboardImage, 400, 300)
+                    If resizedClipboardImage IsNot clipboardImage Then clipboardImage.Dispose()
+                    clipboardImage = resizedClipboardImage
                     Dim imagePath As String = Application.Current.Folders.GetTempFilepath(".jpg")
                     clipboardImage.Save(imagePath)
+                    clipboardImage.Dispose()
 
                     ImageChange = New UndoableChange(Person, "Image", StringFunctions.FileContentsBase64(imagePath), Person.Image)
                 Else
@@ -361,6 +365,7 @@ Public Class pnlLibYDKEPersonnel_OLD
     End Sub
 
     Private Sub ShowImage(YDKEEmployee As YDKE_Employee)
+        Dim previousImage As Image = PictureBox1.Image
         Dim Base64Image As String = YDKEEmployee.Image
         ' An empty string means no picture. Anything else must be valid Base64, or Convert throws
         ' a FormatException.
@@ -373,15 +378,19 @@ Public Class pnlLibYDKEPersonnel_OLD
             ' so the MemoryStream must not be disposed while PictureBox1 still shows this picture.
             PictureBox1.Image = Image.FromStream(ms)
         End If
+        If previousImage IsNot Nothing Then previousImage.Dispose()
     End Sub
 
     Private Function GetResizedImagePath(OriginalPath As String) As String
         ' Images from files are resized to 600 by 600 and saved to a temporary path with the
         ' original extension.
-        Dim ImageResized As Image = Imaging.Utils.Resize(Image.FromFile(OriginalPath), 600, 600, True)
+        Dim OriginalImage As Image = Image.FromFile(OriginalPath)
+        Dim ImageResized As Image = Imaging.Utils.Resize(OriginalImage, 600, 600, True)
 
         Dim ImagePathResized As String = Application.Current.Folders.GetTempFilepath(IO.Path.GetExtension(OriginalPath), "", True)
         ImageResized.Save(ImagePathResized)
+        ImageResized.Dispose()
+        If OriginalImage IsNot ImageResized Then OriginalImage.Dispose()
 
         Return ImagePathResized
     End Function
