@@ -325,16 +325,16 @@ Namespace Products
             ' The loop runs NumberOfModules + 1 times. The last pass, m = NumberOfModules, draws
             ' the grey block on top of the coloured ones.
             For m As Integer = 0 To Me.NumberOfModules
-                ' Heights here are raw mm values divided by 1000, and each step adds a 5 mm gap.
-                ' Example: PostHeigth 200 gives a step of 0.205, so block 2 starts at 0.41.
-                Dim mult As Double = (PostHeigth + 5) / 1000
+                ' Heights here are raw mm values converted to the length unit, and each step adds a 5 mm gap.
+                ' Example in metres: PostHeigth 200 gives a step of 0.205, so block 2 starts at 0.41.
+                Dim mult As Double = ConvertDimensionsToLength(PostHeigth + 5, LenUnit)
 
                 Dim M1 As New VectorDraw.Geometry.Matrix
                 M1.TranslateMatrix(0.0, 0.0, m * mult)
                 If (m = Me.NumberOfModules) Then
-                    figs.AddRange(CommonSketches.GetExtruded3DPolyline(doc, line, GroundCleareance / 1000, Color.Gray, extrude_Style, M1, Nothing, Nothing))
+                    figs.AddRange(CommonSketches.GetExtruded3DPolyline(doc, line, ConvertDimensionsToLength(GroundCleareance, LenUnit), Color.Gray, extrude_Style, M1, Nothing, Nothing))
                 Else
-                    figs.AddRange(CommonSketches.GetExtruded3DPolyline(doc, line, PostHeigth / 1000, pColor, extrude_Style, M1, Nothing, Nothing))
+                    figs.AddRange(CommonSketches.GetExtruded3DPolyline(doc, line, ConvertDimensionsToLength(PostHeigth, LenUnit), pColor, extrude_Style, M1, Nothing, Nothing))
                 End If
             Next
 
