@@ -178,8 +178,8 @@ Namespace Products
 			Dim Mdl As DieselGeneratorModel = DieselGeneratorModels.FirstOrDefault(Function(m) m.KVA >= 50)
 
 			' If no model reaches 50 kVA the last model is used, so 20, 40 gives 40. On an empty
-			' table Last throws InvalidOperationException.
-			Return If(Mdl, DieselGeneratorModels.Last)
+			' table Nothing is returned.
+			Return If(Mdl, DieselGeneratorModels.LastOrDefault)
 
 		End Function
 	End Class
