@@ -2,7 +2,7 @@ Imports VelmeMex.DataTypes
 Imports VelmeMex.Products
 
 Namespace Products
-    Public Class ElectricMotorModel
+    Partial Public Class ElectricMotorModel
         Inherits Model
 
 #Region " Properties "
