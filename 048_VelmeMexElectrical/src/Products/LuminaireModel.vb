@@ -409,7 +409,7 @@ Namespace Products
 
             Dim x As Double = Units.ConvertDimensionsToLength(Me.Length, LenUnit)
             Dim y As Double = Units.ConvertDimensionsToLength(Me.Depth, LenUnit)
-            Dim z As Double = Units.ConvertDimensionsToLength(Me.Height, LenUnit)
+            Dim z As Double = Units.ConvertDimensionsToLength(Me.Height, 801)
 
             Dim lstAuxPLines As New List(Of Polyline)
             ' GetFilletedPolyline fills lstAuxPLines as a side effect. The list must exist before
@@ -426,8 +426,8 @@ Namespace Products
                 Case Else '-> Shaded
                     KRenderMode = Drawings.CommonSketches.KapakiaStyles.Shaded
             End Select
-            ' The housing is the outline extruded by the fitting's height in the caller's length
-            ' unit.
+            ' The housing is the outline extruded by the fitting's height in the same length
+            ' unit as the outline.
             FigList.AddRange(Drawings.CommonSketches.GetExtruded3DPolyline(document.vdDoc, PL, z, pColor, KRenderMode))
 
             For Each auxPL As Polyline In lstAuxPLines
