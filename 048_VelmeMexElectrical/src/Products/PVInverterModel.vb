@@ -157,7 +157,7 @@ Public Class PVInverterModel
             Return If(P_MPPT_max = 0.0, P_dcr / NumberOfMPPTs, P_MPPT_max)
         End Get
     End Property
-    Private _P_acr As New TDoubleU(0.0, UnitTypes.Power, "Pacr", "N2", Decimal.MinValue, Decimal.MaxValue, 1, "", "", True, "Cat_Input_DC")
+    Private _P_acr As New TDoubleU(0.0, UnitTypes.Power, "Pacr", "N2", Decimal.MinValue, Decimal.MaxValue, 1, "", "", True, "Cat_Output_AC")
     Public Property P_acr As Double
         Get
             Return _P_acr.Value
@@ -185,7 +185,7 @@ Public Class PVInverterModel
             _I_AC_max.Value = value
         End Set
     End Property
-    Private _V_acr As New TDoubleU(230.0, UnitTypes.Voltage, "Vacr", "N0", Decimal.MinValue, Decimal.MaxValue, 1, "", "", True, "Output_AC")
+    Private _V_acr As New TDoubleU(230.0, UnitTypes.Voltage, "Vacr", "N0", Decimal.MinValue, Decimal.MaxValue, 1, "", "", True, "Cat_Output_AC")
     Public Property V_acr As Double
         Get
             Return _V_acr.Value
@@ -356,10 +356,12 @@ Public Class PVInverterModel
         figs.AddRange(Drawings.CommonSketches.GetExtruded3DPolyline(doc, p_, mLength, pColor, vd))
 
         Dim TurnObjectByX As New VectorDraw.Geometry.Matrix()
-        ' The switch is rotated a quarter turn about X, then moved to y = -mHeight/2 and to half
+        ' The switch is rotated a quarter turn about X, then moved half the depth below Center and to half
         ' the extrusion height.
         TurnObjectByX.RotateXMatrix(CDbl(0.5 * Math.PI))
-        TurnObjectByX.TranslateMatrix(0.0, -0.5 * mHeight, 0.5 * mLength)
+        Dim pSwitch As Geometry.Point = CenterPoint.Polar(CDbl(-Math.PI / 2), mHeight / 2)
+        pSwitch.Z = 0.5 * mLength
+        TurnObjectByX.TranslateMatrix(pSwitch.TogPoint)
         ' These locals hide the class's Height and Length properties for the rest of this method,
         ' so the inverter's own values must be reached through Me. They are fixed drawing sizes
         ' and do not follow LenUnit or the housing size.
