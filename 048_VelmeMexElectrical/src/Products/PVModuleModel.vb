@@ -168,7 +168,7 @@ Namespace Products
             End Set
         End Property
 
-        Private _Efficiency_STC As TDoubleU = New TDoubleU(0.0, 5001, "η", "N2", Decimal.MinValue, Decimal.MaxValue, 1, "", "Open-circuit voltage", True, "Cat_STC_Electrical_data")
+        Private _Efficiency_STC As TDoubleU = New TDoubleU(0.0, 5001, "η", "N2", Decimal.MinValue, Decimal.MaxValue, 1, "", "Efficiency", True, "Cat_STC_Electrical_data")
 
         Public Property Efficiency_STC() As Double
             Get
@@ -412,7 +412,7 @@ Namespace Products
 #Region "---------------------------- Private functions  --------------------------------------------------------------------"
 
         ''' <summary>
-        ''' Returns an empty list when the sun is within 1° of the horizon. Otherwise it returns one
+        ''' Returns an empty list when the sun is less than 1° above the horizon. Otherwise it returns one
         ''' ground polygon running from the array base to the shadow of its raised edge.
         ''' </summary>
         Private Function GetShadingFigures(doc As vdDocument, Warray As Double, Harray As Double, NorthDegrees As Double,
@@ -428,7 +428,7 @@ Namespace Products
 
             ' As the altitude nears zero, Tan(alti) nears zero and the shadow length Lvt / Tan
             ' grows without bound.
-            If Math.Abs(sunPos.Altitude) < 1 Then
+            If sunPos.Altitude < 1 Then
                 ' if sun.Altitude = 0  -> a superposition of two faces
                 Return list
             End If
