@@ -37,6 +37,11 @@ Public Class Util
     Private Const DOWN As Double = -1.5707963267948966
 
     ''' <summary>
+    ''' Preview mouse pointer, created once and reused by every refresh.
+    ''' </summary>
+    Private Shared PreviewCursor As System.Windows.Forms.Cursor
+
+    ''' <summary>
     ''' Builds the arrow as one revolved solid from a closed half-profile. The solid gets a fixed
     ''' quarter turn about X, then mat1 is applied when it is given. Example: Diameter 0.1 and
     ''' Height 1 put the shaft edge at x = -0.05 up to y = 0.5 and the head edge at x = -0.1,
@@ -144,7 +149,11 @@ Public Class Util
 
         If CurveResolution = 0 Then
             Dim MyPline As New Geometry.Polyline(False, Origin, F)
-            resultFigures.Add(MyPline.ToVdPolyline(doc, MyColor))
+            Dim MyVdPline As vdFigure = MyPline.ToVdPolyline(doc, MyColor)
+            If mat1 IsNot Nothing Then
+                MyVdPline.Transformby(mat1)
+            End If
+            resultFigures.Add(MyVdPline)
 
             Return resultFigures
         Else
@@ -300,7 +309,7 @@ Public Class Util
 
         '' Cylinder
 
-        Dim A As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0), CurveResolution, Diam)
+        Dim A As Geometry.Polyline = Geometry.Polyline.GetNGon(New Geometry.Point(0, 0), CurveResolution, Diam / 2)
         MyFigures.Add(Drawings.CommonSketches.GetPolyfaceFromExtrusion(doc, A, Height, True, MyColor, Mat))
         Return MyFigures
     End Function
@@ -351,8 +360,13 @@ Public Class Util
         VD.ActiveDocument.Model.Entities.RemoveAll()
         VD.BringToFront()
 
-        Dim Buff As IntPtr = Imaging.Utils.GetIcon("cursors\black_arrow.png").ToBitmap().GetHicon
-        VD.SetCustomMousePointer(New System.Windows.Forms.Cursor(Buff))
+        If PreviewCursor Is Nothing Then
+            Using Bmp As System.Drawing.Bitmap = Imaging.Utils.GetIcon("cursors\black_arrow.png").ToBitmap()
+                Dim Buff As IntPtr = Bmp.GetHicon
+                PreviewCursor = New System.Windows.Forms.Cursor(Buff)
+            End Using
+        End If
+        VD.SetCustomMousePointer(PreviewCursor)
 
         If TypeOf Model Is PVInverterModel Then
             Dim MyColor As Color = Color.LightGray
