@@ -131,7 +131,7 @@ Public Class pnlElectricalModels
                 Grids.ExportDBGridToExcel(GridModels, "")
 
             Case "gridautosizecolumns", "columnautofit"
-                GridModels.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.None, True)
+                GridModels.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.AllRowsInBand, True)
 
             Case "cut", cmnuCutModels.Name.ToLowerInvariant
                 pnlProducts.ClipboardCopyModels(True, Me.GridModels, Me._xModels)
