@@ -50,7 +50,7 @@ Namespace Reports
         Public Sub InitializeHeaderFooter()
             Dim PageString As String = L("Page", "Σελίδα")
             Dim PageOfString As String = L("of", "από")
-            InitializeHeaderFooterForProjectReport(_Doc, Nothing, _OfficeName, _FooterDate, _ProjectName, PageString, PageOfString)
+            InitializeHeaderFooterForProjectReport(_Doc, _Logo, _OfficeName, _FooterDate, _ProjectName, PageString, PageOfString)
         End Sub
 
         ''' <summary>
