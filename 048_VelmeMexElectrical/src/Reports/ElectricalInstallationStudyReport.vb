@@ -36,7 +36,7 @@ Namespace Reports
             ' Without a "TightParagraph" style, a copy of the paragraph style with no space above
             ' or below is added to the document.
             If tightParagraphStyle Is Nothing Then
-                tightParagraphStyle = document.GetStyle(Style.StyleType.Paragraph).Copy
+                tightParagraphStyle = document.GetStyle(Style.StyleType.Paragraph).CopyWith("TightParagraph")
                 tightParagraphStyle.SpaceAfter = 0
                 tightParagraphStyle.SpaceBefore = 0
                 document.Styles.Add(tightParagraphStyle)
