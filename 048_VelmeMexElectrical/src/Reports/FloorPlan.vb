@@ -114,7 +114,7 @@ Public Class FloorPlan
         Dim formAttributeValues As Dictionary(Of String, String) = Tools.ElectricalTools.FormAttributeValues(_Project, _floor, True)
         ' SCALE is added only when the form values lack it. The "N2" format gives two decimals in
         ' the current culture.
-        If Not formAttributeValues.ContainsKey("SCALE") Then formAttributeValues.Add("SCALE", _Project.Building.ActiveFloor.PrintSettings.Scale.ToString("N2"))
+        If Not formAttributeValues.ContainsKey("SCALE") Then formAttributeValues.Add("SCALE", _floor.PrintSettings.Scale.ToString("N2"))
         Dim formBlock As vdInsert = GetFormBlock(formLayer.Name, formAttributeValues)
         If formBlock IsNot Nothing Then
             formBlock.SetUnRegisterDocument(_dc.Document)
@@ -243,7 +243,10 @@ Public Class FloorPlan
                 End If
             End If
         Next
-        If bottomLeft Is Nothing OrElse topRight Is Nothing Then Exit Sub
+        If bottomLeft Is Nothing OrElse topRight Is Nothing Then
+            attLogo.Dispose()
+            Exit Sub
+        End If
         Dim LogoBox As New VelmeMex.Geometry.Box(bottomLeft, topRight)
 
         '--- FitInto
@@ -257,6 +260,7 @@ Public Class FloorPlan
         ' The image definition loads by file name, so the decoded logo is written to a temp PNG
         ' first.
         attLogo.Save(tempImg, ImageFormat.Png)
+        attLogo.Dispose()
         '--- Insert Image from Temp file
         Dim newImageDef As New vdImageDef()
         newImageDef.FileName = tempImg
