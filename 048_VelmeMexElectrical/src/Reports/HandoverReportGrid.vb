@@ -82,6 +82,7 @@ Namespace Reports
 
 			' Attach the handler before DataSource is assigned, so the new columns get their
 			' captions, activation and sums when the layout is initialised.
+			RemoveHandler Me.InitializeLayout, AddressOf Me.HandoverReport_InitializeLayout
 			AddHandler Me.InitializeLayout, AddressOf Me.HandoverReport_InitializeLayout
 
 			Me.DataSource = BuildDataTable()
@@ -181,7 +182,8 @@ Namespace Reports
 					Exit Sub
 				End If
 
-				Dim unitPrice As Double = Double.Parse(e.Cell.Value.ToString())
+				Dim unitPrice As Double = 0
+				Double.TryParse(Convert.ToString(e.Cell.Value), unitPrice)
 
 				' Subtotal = price × count; for example 12.5 × 4 = 50.
 				e.Cell.Row.Cells(SubTotalColumn).Value = unitPrice * CDec(e.Cell.Row.Cells(TotalColumn).Value)
