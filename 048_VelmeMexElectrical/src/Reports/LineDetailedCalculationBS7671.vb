@@ -464,7 +464,7 @@ Namespace Reports
             pl.Add(q(_SharedStrings.LocalizedString("ElectroMagneticProtectionOperationCurrent"), "I<sub>5</sub>", c.I5.ToString("N0"), "A"))
             pl.Add(q($"{_SharedStrings.LocalizedString("MaximumDisconnectionTime")}, Table 41.1", "t<sub>trip,max</sub>", c.Cable.tmax.ToString("N3"), "s"))
             pl.Add(q(_SharedStrings.LocalizedString("CalculatedDisconnectionTime"), "t<sub>trip</sub>", c.Cable.ta.ToString("N3"), "s"))
-            pl.Add(q(_SharedStrings.LocalizedString("BasicConditionHolds"), "I<sub>5</sub> < I<sub>a</sub>", IIf(c.I5 < c.Io, $"{c.I5.ToString("N0")} < {c.Cable.Ia.ToString("N0")}", "").ToString, Nothing))
+            pl.Add(q(_SharedStrings.LocalizedString("BasicConditionHolds"), "I<sub>5</sub> < I<sub>a</sub>", IIf(c.I5 < c.Cable.Ia, $"{c.I5.ToString("N0")} < {c.Cable.Ia.ToString("N0")}", "").ToString, Nothing))
 
             pl = New List(Of TSystem.Quaduple(Of String, String, String, String))
             pcts.Add(_SharedStrings.LocalizedString("EarthFaultData"), pl)
