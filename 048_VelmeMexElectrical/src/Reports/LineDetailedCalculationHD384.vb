@@ -87,10 +87,10 @@ Namespace Reports
 
                 For Each c In panel.AllCircuits
 
-                    ' In panel mode the test is on the panel's incomer grouping, so all circuits
-                    ' of a panel are included or skipped together. The GetType comparison is
-                    ' exact: a class derived from GroupingHD384 does not pass.
-                    If panel.IncomerCable.Grouping.GetType IsNot GetType(GroupingHD384) Then
+                    ' In panel mode each circuit is tested on its own cable grouping, as in
+                    ' circuit-list mode. The GetType comparison is exact: a class derived from
+                    ' GroupingHD384 does not pass.
+                    If c.Cable.Grouping.GetType IsNot GetType(GroupingHD384) Then
                         Continue For
                     End If
 
