@@ -70,6 +70,7 @@ Namespace Reports
                         Dim slNo As Integer = 0
                         Dim SumTotalPower As Double = 0
                         For Each circ In _project.AbsorbedPower.GetCircuitsPerCriticality()(lsCrit)
+                            If _listPinakes IsNot Nothing AndAlso Not _listPinakes.Contains(circ.Pinakas) Then Continue For
                             slNo += 1
                             .AddCell(slNo.ToString, , , Documents.Style.HorizontalAlignments.Center, , 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
                             .AddCell(circ.Pinakas.ShortName, , , , , 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
