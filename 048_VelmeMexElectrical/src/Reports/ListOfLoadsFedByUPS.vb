@@ -74,6 +74,7 @@ Namespace Reports
                     Dim num As Integer = 0
                     Dim total As Double = 0
                     For Each loadCircuit As Circuit In _project.AbsorbedPower.GetCircuitsPerCriticality()(lc)
+                        If _listPinakes IsNot Nothing AndAlso Not _listPinakes.Contains(loadCircuit.Pinakas) Then Continue For
                         num += 1
                         tbl.AddCell((num).ToString, , , Documents.Style.HorizontalAlignments.Center, , 1, 1) 'Serial no 
                         tbl.AddCell(loadCircuit.Pinakas.ShortName)
