@@ -78,6 +78,9 @@ Namespace Reports
                     Dim cc As Integer = 0
                     Dim pow As Double = 0
                     For Each ccc As Circuit In _project.AbsorbedPower.GetCircuitsPerCriticality.Item(crit)
+                        If _listPinakes IsNot Nothing AndAlso Not _listPinakes.Contains(ccc.Pinakas) Then
+                            Continue For
+                        End If
                         cc += 1
                         t.AddCell(cc.ToString, Nothing, Nothing, Documents.Style.HorizontalAlignments.Center)
                         t.AddCell(ccc.Pinakas.ShortName)
