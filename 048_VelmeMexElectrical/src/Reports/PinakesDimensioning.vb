@@ -54,6 +54,7 @@ Namespace Reports
 
 			_Project = Project
 			_ReportSettings = _Project.ReportSettings
+			If Pinakes IsNot Nothing Then _Pinakes.AddRange(Pinakes)
 
 		End Sub
 
@@ -80,6 +81,8 @@ Namespace Reports
 			'TITLE
 			Content.Add(New Bookmark(Title, _Doc.GetStyle(Style.StyleType.H1)))
 
+			Dim DrawingAdded As Boolean = False
+
 			For Each Panel In _Pinakes
 
 				' IndexOf returns the first match, so a panel selected twice reports the same
@@ -90,6 +93,10 @@ Namespace Reports
 
 				' Panels without dimensions add nothing, not even a bookmark.
 				If Panel IsNot Nothing AndAlso Panel.HasDimensions Then
+
+					' The break goes only between drawn pages, before every drawing but the first.
+					If DrawingAdded Then Content.Add(New PageBreak)
+					DrawingAdded = True
 
 					' Each dimensional drawing occupies exactly one page, hence the fixed "1 of
 					' 1".
@@ -106,16 +113,13 @@ Namespace Reports
 					                                                 VectorDraw.Professional.vdObjects.vdFileProperties.PDFExportPropertiesFlags.ExportLayers Or
 					                                                 VectorDraw.Professional.vdObjects.vdFileProperties.PDFExportPropertiesFlags.ExportSolidFill
 					DC.Document.SaveAs(PDF)
+					DC.Dispose()
 					' ShrinkToFit keeps a drawing larger than the sheet inside the page.
 					Dim PDFP = New PDFPage(PDF, 1, 0, 100) With {.SizeMode = PDFPage.SizeModes.ShrinkToFit}
 
 					If Panel.Dimensions.PrintSettings.Landscape Then PDFP.Rotation = 90
 
 					Content.Add(PDFP)
-					' The break goes only between pages, by reference to the last selected item.
-					' If that last panel has no dimensions, the page before it still ends with a
-					' break.
-					If Panel IsNot _Pinakes.LastItem Then Content.Add(New PageBreak)
 
 				End If
 
