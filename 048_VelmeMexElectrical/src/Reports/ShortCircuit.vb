@@ -54,11 +54,11 @@ Namespace Reports
 
 
         Public Sub SetPinakesSelection(ByVal PinakesSelection As VelmeMex.TSystem.ComponentModel.ExtendedList(Of Pinakas)) Implements Electrical.UI.IReportWithPinakesSelection.SetPinakesSelection
-            _Pinakes.Clear()
-            ' Medium-voltage panels are removed from the selection before it is copied in, so they
+            _Pinakes = New TSystem.ComponentModel.ExtendedList(Of Pinakas)
+            ' Medium-voltage panels are removed after the selection is copied in, so they
             ' get no short-circuit page.
-            PinakesSelection.RemoveItems(Function(p) p.NodeVoltageType = NodeTypeID.MediumVoltage)
             _Pinakes.AddRange(PinakesSelection)
+            _Pinakes.RemoveItems(Function(p) p.NodeVoltageType = NodeTypeID.MediumVoltage)
         End Sub
 
         Public Sub InitializeHeaderFooter()
