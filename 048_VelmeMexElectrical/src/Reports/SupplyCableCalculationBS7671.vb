@@ -52,6 +52,7 @@ Public Class SupplyCableCalculationBS7671
         Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, _strings.LocalizedString("Project"), $"{_RS.Office} {_project.FullName}"))
         Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
 
+        Dim anyPrinted As Boolean = False
         For Each p As Pinakas In _listPinakes
             ' Only panels whose incomer grouping is exactly GroupingBS7671 are printed; a subclass
             ' fails this exact type test too. The DirectCast and TryCast calls in the table
@@ -63,6 +64,11 @@ Public Class SupplyCableCalculationBS7671
                 ' both times.
                 Dim idx As Integer = _listPinakes.IndexOf(p) + 1, cnt As Integer = _listPinakes.Count
                 RaiseEvent FillStatusChanged($"{_strings.LocalizedString("Panel")}: {p.ShortName} ({idx}/{cnt})", cnt, idx)
+
+                ' A break goes before every printed panel except the first, so none follows the
+                ' last panel printed.
+                If anyPrinted Then Content.Add(New PageBreak)
+                anyPrinted = True
 
                 Content.Add(New Bookmark($"{p.ShortName} , {Title}", _doc.GetStyle(Style.StyleType.Heading3)))
 
@@ -81,9 +87,6 @@ Public Class SupplyCableCalculationBS7671
                 Content.Add(GetVoltageDropTable(p))
                 Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
 
-                ' This compares against the last item of the whole selection, not the last panel
-                ' printed, so no break follows the final entry in the list.
-                If Not p Is _listPinakes.LastItem Then Content.Add(New PageBreak)
             End If
         Next
 
