@@ -78,10 +78,16 @@ Namespace Reports
             Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall")))
 
             Dim p As Pinakas
+            Dim printedAny As Boolean = False
             For Each p In _listPinakes
                 ' This is an exact type match, so panels with any other grouping, including a type
                 ' derived from GroupingHD384, are left out of this report.
                 If p.IncomerCable.Grouping.GetType IsNot GetType(GroupingHD384) Then Continue For
+
+                ' A page break separates each printed panel from the one printed before it, so
+                ' none follows the last printed panel.
+                If printedAny Then Content.Add(New PageBreak())
+                printedAny = True
 
                 'Data
                 Dim step_ = _listPinakes.IndexOf(p) + 1
@@ -104,9 +110,6 @@ Namespace Reports
                 Content.Add(GetVoltageDropTable(p))
                 Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall")))
 
-                ' This is a reference comparison with the list's last entry, so no page break
-                ' follows that entry.
-                If p IsNot _listPinakes.LastItem Then Content.Add(New PageBreak())
             Next
 
         End Sub
