@@ -48,6 +48,11 @@ Public Class SupplyCableCalculationIEC60364
 		Content.Add(Template.ReportSectionTitle(_doc, PageNetWidth, Title, _strings.LocalizedString("Project"), $"{_RS.Office} {_project.FullName}"))
 		Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
 
+		Dim lastPrinted As Pinakas = Nothing
+		For Each candidate In _listPinakes
+			If candidate.IncomerCable.Grouping.GetType Is GetType(GroupingIEC60364) Then lastPrinted = candidate
+		Next
+
 		For Each panel In _listPinakes
 			' The check is on the exact runtime type, so a grouping derived from GroupingIEC60364
 			' is skipped too. Body3 and Body4 cast the grouping to GroupingIEC60364 and rely on
@@ -72,9 +77,9 @@ Public Class SupplyCableCalculationIEC60364
 			Content.Add(GetBody4Table(panel))
 			Content.Add(GetBody5Table(panel))
 
-			' The test compares by reference with the last list item. If that item is skipped by
-			' the filter above, the last printed panel is still followed by a break.
-			If panel IsNot _listPinakes.LastItem Then Content.Add(New PageBreak)
+			' The test compares by reference with the last panel that passes the filter above, so
+			' the last printed panel is not followed by a break.
+			If panel IsNot lastPrinted Then Content.Add(New PageBreak)
 		Next
 
 	End Sub
@@ -201,7 +206,7 @@ Public Class SupplyCableCalculationIEC60364
 					AddFourColumnRow(table, _strings.LocalizedString("NeutralCurrent"), "I<sub>bn</sub> = I<sub>b</sub>·3·(k<sub>III</sub>/100)", $"{p.IncomerCable.Ibn:N1}", "A")
 				Else
 					.AddCell(_strings.LocalizedString("SizeSelectionOn"))
-					.AddCell("Neutral current", , , Style.HorizontalAlignments.Right, , 3)
+					.AddCell(_strings.LocalizedString("NeutralCurrent"), , , Style.HorizontalAlignments.Right, , 3)
 					.AddCell(_strings.LocalizedString("CurrentInAccount"))
 					.AddCell("I'<sub>b</sub> = I<sub>bn</sub>", , , Style.HorizontalAlignments.Right, , 3)
 					AddFourColumnRow(table, _strings.LocalizedString("NeutralCurrent"), "I<sub>bn</sub> = I<sub>b</sub>·3·(h/100)", $"{p.IncomerCable.Ibn:N1}", "A")
