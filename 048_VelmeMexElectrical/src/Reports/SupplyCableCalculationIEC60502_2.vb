@@ -59,6 +59,10 @@ Namespace Reports
             Content.Add(Template.ReportSectionTitle(_Doc, PageNetWidth, Title, _Strings.LocalizedString("Project"), $"{_RS.Office} {_Project.FullName}"))
             Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall")))
             Dim idx As Integer
+            Dim lastPrinted As Pinakas = Nothing
+            For Each candidate As Pinakas In _listPinakes
+                If candidate.IncomerCable.Grouping.GetType Is GetType(GroupingIEC60502_2) Then lastPrinted = candidate
+            Next
             For Each _Pinakas As Pinakas In _listPinakes
                 ' Only panels whose incomer grouping is exactly GroupingIEC60502_2 are printed;
                 ' the type test is exact, so a derived grouping type is skipped as well.
@@ -80,9 +84,9 @@ Namespace Reports
                 Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall")))
                 Content.Add(GetVoltageDropTable(_Pinakas))
                 Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall")))
-                ' This compares against the last entry of the whole selection. Every printed panel
-                ' except that entry gets a page break after it.
-                If Not _Pinakas Is _listPinakes.LastItem Then
+                ' This compares against the last printed panel of the selection. Every printed panel
+                ' except that one gets a page break after it.
+                If Not _Pinakas Is lastPrinted Then
                     Content.Add(New PageBreak)
                 End If
             Next
