@@ -217,7 +217,7 @@ Namespace Reports
                         AddFourColumnRow(table, _strings.LocalizedString("NeutralCurrent"), "I<sub>bn</sub> = I<sub>b</sub>·3·(k<sub>III</sub>/100)", $"{p.IncomerCable.Ibn:N1}", "A")
                     Else
                         .AddCell(_strings.LocalizedString("SizeSelectionOn"), Nothing, Nothing, Nothing, Nothing)
-                        .AddCell("Neutral current", Nothing, Nothing, Documents.Style.HorizontalAlignments.Center, Nothing, 3)
+                        .AddCell(_strings.LocalizedString("NeutralCurrent"), Nothing, Nothing, Documents.Style.HorizontalAlignments.Center, Nothing, 3)
                         .AddCell(_strings.LocalizedString("CurrentInAccount"), Nothing, Nothing, Nothing, Nothing)
                         .AddCell("I'<sub>b</sub> = I<sub>bn</sub>", Nothing, Nothing, Documents.Style.HorizontalAlignments.Center, Nothing, 3)
                         AddFourColumnRow(table, _strings.LocalizedString("NeutralCurrent"), "I<sub>bn</sub> = I<sub>b</sub>·3·(h/100)", $"{p.IncomerCable.Ibn:N1}", "A")
@@ -311,7 +311,7 @@ Namespace Reports
                 ' single-phase (outgoing and return conductor) and 1.732 ≈ √3 for three-phase. For
                 ' example, Ib = 60 A, 2 parallel cables, Z = 0.05 Ω and three phases give
                 ' 1.732·30·0.05 ≈ 2.60 V.
-                Dim Δu = If(p.Phases = 1, 2 * (c.Ib / c.NoOfParallel) * c.Z, 1.732 * (c.Ib / c.NoOfParallel) * c.Z)
+                Dim Δu = If(inverter.Phases = 1, 2 * (c.Ib / c.NoOfParallel) * c.Z, 1.732 * (c.Ib / c.NoOfParallel) * c.Z)
                 Dim dvFormula = If(inverter.Phases = 1, "ΔU = 2·I<sub>b</sub>·Z", "ΔU = 1.732·I<sub>b</sub>·Z")
                 AddFourColumnRow(table, _strings.LocalizedString("CableVotlageDrop"), dvFormula, $"{Δu:N2}", "V")
                 ' Both percentages are read from the incomer cable as stored values; they are not
