@@ -98,6 +98,8 @@ Namespace Reports
                 oTable.AddCell(Symbol.Name, _Doc.GetStyle("Plain"), Nothing, -1, Style.VerticalAlignments.Middle)
             Next
 
+            vdComponent.Dispose()
+
             Me.Content.Add(oTable)
 
         End Sub
