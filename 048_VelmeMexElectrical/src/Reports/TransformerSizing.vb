@@ -147,7 +147,7 @@ Public Class TransformerSizing
                 AddFourColumnRow(Table, _strings.LocalizedString("NominalVoltageSecond"), "<b>U2</b>", String.Format("{0:N0}", Transformer.Model.TransformerTable.V2 * 1000), "V")
                 AddFourColumnRow(Table, _strings.LocalizedString("ShortCircuitVoltage"), "<b>uk</b>", String.Format("{0:N2}", Transformer.Uz), "%")
                 AddFourColumnRow(Table, _strings.LocalizedString("IndicativeSize"), "<b>WxLxH</b>", String.Format("{0}", Transformer.Model.DimensionsOnly), "mm")
-                AddFourColumnRow(Table, _strings.LocalizedString("IndicativeWeight"), "<b>uk</b>", String.Format("{0:N2}", Transformer.Model.Weight), "kg")
+                AddFourColumnRow(Table, _strings.LocalizedString("IndicativeWeight"), "", String.Format("{0:N2}", Transformer.Model.Weight), "kg")
 
             Next
 
