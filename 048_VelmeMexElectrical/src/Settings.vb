@@ -183,7 +183,7 @@ Public Class Settings
         ' converted here.
         If GetType(Elements.Grouping) Is DefaultGrouping.GetType Then
             DefaultGrouping = Elements.GroupingHD384.FromOldGrouping(DefaultGrouping)
-            DefaultGrouping.Cable = Nothing
+            Me._DefaultGrouping.Cable = Nothing
         End If
 
     End Sub
@@ -489,9 +489,9 @@ Public Class Settings
         Get
             ' The default table's model is expected to be a TransformerModel.
             Dim model As TransformerModel = GetDefaultModel(VelmeMex.Products.Categories.Transformers.ToString)
-            ' V1 below 1 counts as a low-voltage table. A V1 of exactly 1 is neither replaced here
-            ' nor in DefaultLowVoltTransformerModel, so both properties keep it.
-            If model.TransformerTable.V1 < 1 Then
+            ' V1 of 1 or less counts as a low-voltage table, the same split as in
+            ' DefaultLowVoltTransformerModel, so every table falls on exactly one side.
+            If model.TransformerTable.V1 <= 1 Then
                 ' There is only one default table for all transformers. When it has the wrong
                 ' voltage class, the first project table of the right class is used. If none
                 ' exists, the default model is returned unchanged.
