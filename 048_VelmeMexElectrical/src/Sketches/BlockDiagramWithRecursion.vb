@@ -492,7 +492,7 @@ Public Class BlockDiagramWithRecursion
         fg.AddFigure(Document.CreateMultilineText(True, s, t1.TogPoint, TextH2, itemdata.Width, 0, PenColors.Magenta, VectorDraw.Professional.Constants.VdConstHorJust.VdTextJustLeft, VectorDraw.Professional.Constants.VdConstVerJust.VdTextJustTop, "0"))
 
         ' Protective Devices on Incomer
-        Dim mp As Point = itemdata.TopLeft.PolarRight(itemdata.Width / 2)
+        Dim mp As Point = itemdata.TopLeft.PolarRight(itemdata.Width / (pinakas.ExtraIncomerCircuits.Count + 2))
         Dim IncomerPoint As New Point(mp)
         If _BDS.ShowIncomerProtectiveDevices Then
             ' Without an overcurrent device, the switch disconnector is drawn in its place. No dot
