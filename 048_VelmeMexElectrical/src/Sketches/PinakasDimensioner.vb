@@ -237,6 +237,7 @@ Namespace Sketches
             End If
 
             Rows = 0
+            EIBPerRow = 4
             If _listEIBDimmerOutputContacts.Count > 0 Then
                 If _listEIBDimmerOutputContacts(0).Poles > 0 Then EIBPerRow = _listEIBDimmerOutputContacts(0).Poles
                 Rows = _listEIBDimmerOutputContacts.Count / EIBPerRow
@@ -250,6 +251,7 @@ Namespace Sketches
             End If
 
             Rows = 0
+            EIBPerRow = 4
             If _listEIBShutterOutputRailContacts.Count > 0 Then
 
                 If _listEIBShutterOutputRailContacts(0).Poles > 0 Then EIBPerRow = _listEIBShutterOutputRailContacts(0).Poles
@@ -475,7 +477,7 @@ Namespace Sketches
                                                                        1,
                                                                        puFloorMountedCabinetNextColumn,
                                                                        Pinakas.Dimensions.FloorMountedWidth,
-                                                                       aLeftPoints,
+                                                                       If(HowManyRows = 1, aLeftPoints, Nothing),
                                                                        True)
                     End If
 
