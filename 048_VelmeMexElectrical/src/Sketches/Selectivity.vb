@@ -256,7 +256,7 @@ Public Class Selectivity
                 p2.x = p1.x
                 p2.y = StartingPoint.Y
                 p3.y = p2.y
-                p3.x = StartingPoint.X + 50
+                p3.x = StartFrom.x + 50
                 p4 = p3.Polar(4.7123889803846897, 10)
                 doc.CreatePline(True, Constants.LINE_COLOR, 0, "Curves", {StartFrom, p1, p2, p3, p4})
                 StartFrom = p4
