@@ -155,7 +155,7 @@ Public Class Singleline
         GetBusBarSketch(_Pinakas.MainBusbar)
         'Draw single-line
 
-        PageNo = System.Math.Max(0, PageNo)
+        PageNo = System.Math.Max(1, PageNo)
         ' Page keys start at 1, and the requested page is limited to the last page.
         PageNo = System.Math.Min(PageNo, _Pages.Count)
         Dim busElements As New List(Of BusbarElement)
@@ -1724,7 +1724,7 @@ Public Class Singleline
                 Dim pLeft As Double = System.Math.Abs(bGroup.GetBoundingBox(False).UpperLeft.x)
                 Dim pRight As Double = System.Math.Abs(bGroup.GetBoundingBox(False).LowerRight.x)
                 If busbar.Pinakas.NodeVoltageType = NodeTypeID.LowVoltage Then
-                    bRight = bRight + CouplerSpaceAfter
+                    pRight = pRight + CouplerSpaceAfter
                 End If
                 Dim m As New Matrix
                 ' Couplers are moved without their children, using the extent of their own figures
