@@ -211,7 +211,7 @@ Namespace Sketches
                 Case "sw1031"
                     Return New Architectural.Sketches.Sketch(s, GetDoubleSwitch3DFigures(d, pInsPt, dRot, Selected, False, False, CylinderResolution, 0.08, 0.02, 0.06, 0.01), False)
                 Case "sw1032"
-                    Return New Architectural.Sketches.Sketch(s, GetDoubleSwitch3DFigures(d, pInsPt, dRot, Selected, False, False, CylinderResolution, 0.08, 0.02, 0.06, 0.01), False)
+                    Return New Architectural.Sketches.Sketch(s, GetDoubleSwitch3DFigures(d, pInsPt, dRot, Selected, True, False, CylinderResolution, 0.08, 0.02, 0.06, 0.01), False)
 
                 Case "hl031-11", "hl031", "hl031-21", "hl031-25"
                     Dim pinakas As PinakasDimensions = Nothing
