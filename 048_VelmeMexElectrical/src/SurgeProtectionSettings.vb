@@ -161,7 +161,7 @@ Public Class SurgeProtectionSettings : Implements ISerializable, _
 	End Property
 
 
-	Private _Td As New TDouble(20, "L_PCH", "", 15, 90)
+	Private _Td As New TDouble(20, "Td", "", 15, 90)
 	''' <summary> Lightning days </summary>
 	Property Td() As Double
 		Get
