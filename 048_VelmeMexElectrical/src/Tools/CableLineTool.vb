@@ -492,6 +492,7 @@ Class CableLineTool
                     If CInt(pDlg.finalSelected) >= 0 Then
                         Dim LineWeight As Double = Math.Round(CInt(pDlg.finalSelected) / 1000, 3)
                         _Project.ToolSettings.CableLinePenWidth = LineWeight
+                        _CableLine.PenWidth = _Project.ToolSettings.CableLinePenWidth
                         CType(Toolset.GetTool("CableLinePenWidth"), NumericUpDown).Value = LineWeight
                         RaiseEvent UpdateVisualisedToolset(Toolset.GetTool("CableLinePenWidth"), False)
                     End If
@@ -502,6 +503,7 @@ Class CableLineTool
                 If pDlg.DialogResult = DialogResult.OK Then
                     CurrentLineType = CStr(pDlg.finalSelected)
                     _Project.ToolSettings.CableLineType = CurrentLineType
+                    _CableLine.LineType = _Project.ToolSettings.CableLineType
                     CType(Toolset.GetTool("CableLineStyle"), Combobox).Value = CurrentLineType
                     RaiseEvent UpdateVisualisedToolset(Toolset.GetTool("CableLineStyle"), False)
                 End If
@@ -864,6 +866,7 @@ Class CableLineTool
             Dim PinakasPoint As aPoint = Nothing
             ' A suggestion is built only when the clicked points include exactly one panel symbol
             ' and exactly one other symbol.
+            If Not _Project.ToolSettings.AutoSuggestCableRoutes Then Exit Sub
             If Not NeedToSuggestRoutes(_Points, SymbolPoint, PinakasPoint) Then Exit Sub
             Dim SymbolToSuggest As eSymbol = SymbolPoint.TopMostElement
             Dim PinakasToSuggest As eSymbol = SymbolPoint.TopMostElement
@@ -962,26 +965,16 @@ Class CableLineTool
     End Sub
 
     ''' <summary>
-    ''' Treats the list as a closed ring. The first point's neighbours are the last and second
-    ''' points; the last point's are the previous and first. Returns the first point lying on the
+    ''' Treats the list as an open path, so the first and last points are never returned and only
+    ''' interior points are tested. Returns the first point lying on the
     ''' line between its neighbours within 1e-6, or Nothing for fewer than two points. Example: for
     ''' (0,0), (1,0), (2,0), (2,1) it returns (1,0).
     ''' </summary>
     Private Shared Function GetSameLinePoint(ByVal Points As List(Of aPoint)) As aPoint
         If Points.Count <= 1 Then Return Nothing
-        For i As Integer = 0 To Points.Count - 1
-            Dim p0 As Point = Nothing
-            Dim p1 As Point = Nothing
-            If i = 0 Then
-                p0 = Points(Points.Count - 1)
-                p1 = Points(i + 1)
-            ElseIf i = Points.Count - 1 Then
-                p0 = Points(i - 1)
-                p1 = Points(0)
-            Else
-                p0 = Points(i - 1)
-                p1 = Points(i + 1)
-            End If
+        For i As Integer = 1 To Points.Count - 2
+            Dim p0 As Point = Points(i - 1)
+            Dim p1 As Point = Points(i + 1)
             Dim l As New Line(p0, p1, "")
             If l.PointOnLine(Points(i), 0.000001) Then
                 Return Points(i)
@@ -991,8 +984,7 @@ Class CableLineTool
     End Function
 
     ''' <summary>
-    ''' Removes one point per pass and rescans until none qualifies. Because of the ring rule, an
-    ''' end point can also be dropped when it lies between the last and second points.
+    ''' Removes one point per pass and rescans until none qualifies. End points are always kept.
     ''' </summary>
     Private Shared Sub RemoveSameLinePoints(ByRef Points As List(Of aPoint))
         Dim sameLinePoint As aPoint = GetSameLinePoint(Points)
