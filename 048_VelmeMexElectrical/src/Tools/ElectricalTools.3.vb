@@ -229,10 +229,9 @@ Partial Public Class ElectricalTools
                 Case Else
                     Continue For
             End Select
-            ' Only the first element of the selection sets the reference panel. If that first
-            ' element is neither a symbol nor a cable, the reference stays Nothing and any later
-            ' symbol or cable makes the search fail.
-            If selection(0) Is e Then
+            ' The first symbol or cable in the selection sets the reference panel. Elements of
+            ' other types are skipped and never set it.
+            If CommonPinakas Is Nothing Then
                 CommonPinakas = CurrentPinakas
             End If
             ' Panels are compared by reference, and a single element without a panel means no
@@ -260,9 +259,9 @@ Partial Public Class ElectricalTools
                 Case Else
                     Continue For
             End Select
-            ' The first element alone sets the reference circuit, and circuits are compared by
+            ' The first symbol or cable alone sets the reference circuit, and circuits are compared by
             ' reference, the same as in GetCommonPinakas.
-            If selection(0) Is e Then
+            If CommonCircuit Is Nothing Then
                 CommonCircuit = CurrentCircuit
             End If
             If CurrentCircuit Is Nothing OrElse CurrentCircuit IsNot CommonCircuit Then
