@@ -79,7 +79,7 @@ Namespace Tools
                         Dim nLW As Double = System.Math.Round(newLW / 100, 2)
 
                         For Each l As Object In selection
-                            result.Add(New Undo.UndoableChange(l, "LineWeight", nLW, oldLW))
+                            result.Add(New Undo.UndoableChange(l, "LineWeight", nLW, Reflection.PropertiesUtil.GetPropertyValue("LineWeight", l)))
                         Next
                         pg.SetPropertyValue(propertyPath, nLW)
                     End If
@@ -172,6 +172,7 @@ Namespace Tools
                     ' changes.
                     Dim frmOutput As New frmPVOutput(selection(0))
                     frmOutput.ShowDialog()
+                    frmOutput.Dispose()
             End Select
 
             Return result
