@@ -242,7 +242,7 @@ Partial Public Class ElectricalTools
                     Dim SBbackup As String = StatusLabel.Text
                     Dim S As VelmeMex.Electrical.Libraries.Symbol = frmBrowseSymbols.SelectedSymbol
 
-                    If S IsNot Nothing Then
+                    If S IsNot Nothing AndAlso IO.File.Exists(S.BlockFullPath) Then
                         Dim filename As String = S.BlockFullPath
                         If IO.File.Exists(filename) Then
                             _ActionFigures = VelmeMex.vdUtil.Documents.DocumentToExplodedFigures(_dcUtil.Document, filename, Nothing, Nothing, False, True)
