@@ -58,7 +58,9 @@ Namespace Tools
             ' The tree is rebuilt from scratch on every call with a fresh image list, so old nodes
             ' and their tags are dropped.
             ProjectTree.Nodes.Clear()
+            Dim oldImages As ImageList = ProjectTree.ImageList
             ProjectTree.ImageList = images
+            If oldImages IsNot Nothing AndAlso oldImages IsNot images Then oldImages.Dispose()
 
             Dim Pinakes As New List(Of eSymbol)
             Dim CAbles As New List(Of CableLine)
@@ -84,14 +86,16 @@ Namespace Tools
             'Project with levels
             Dim levelNode As TreeNode = ProjectTree.Nodes.Add("FLOOR", Building.ActiveFloor.Name, "Level", "Level")
             levelNode.Tag = Building.ActiveFloor
+            ' Roomless symbols are gathered before the room loop, so on a floor with no rooms
+            ' they still reach the tree.
+            For Each es As eSymbol In Symbols
+                If es.Room Is Nothing AndAlso Not RoomlessSymbols.Contains(es) Then RoomlessSymbols.Add(es)
+            Next
             'With a level add all rooms and their symbols
             For Each rm As Room In Building.ActiveFloor.GetAllRooms
                 Dim rmNode As TreeNode = levelNode.Nodes.Add("ROOM", rm.Name, "Room", "Room")
                 rmNode.Tag = rm
                 For Each es As eSymbol In Symbols
-                    ' Roomless symbols are gathered only while looping over rooms, so on a floor
-                    ' with no rooms they never reach the tree.
-                    If es.Room Is Nothing AndAlso Not RoomlessSymbols.Contains(es) Then RoomlessSymbols.Add(es)
                     If es.Room IsNot rm Then Continue For
                     Dim pText As String = ""
                     Dim format As String = PropertiesUtil.GetPropertySchemaInfo(es, "Power").Format
@@ -151,7 +155,7 @@ Namespace Tools
                         If es.Pinakas Is pinakas.Pinakas AndAlso es.Circuit Is cs Then
                             TargetNode = colNode
                             ActivePowerAssigned += es.Power
-                        ElseIf es.Pinakas IsNot Nothing AndAlso es.Circuit Is Nothing AndAlso Not DoneSymbols.Contains(es) Then
+                        ElseIf es.Pinakas Is pinakas.Pinakas AndAlso es.Circuit Is Nothing AndAlso Not DoneSymbols.Contains(es) Then
                             TargetNode = csNode
                             ActivePowerUnassigned += es.Power
                         End If
@@ -185,7 +189,7 @@ Namespace Tools
                         If ca.Pinakas Is pinakas.Pinakas AndAlso ca.Circuit Is cs Then
                             TargetNode = colNode_c
                             CableAssigned += ca.CableLength
-                        ElseIf ca.Pinakas IsNot Nothing AndAlso ca.Circuit Is Nothing AndAlso Not DoneCables.Contains(ca) Then
+                        ElseIf ca.Pinakas Is pinakas.Pinakas AndAlso ca.Circuit Is Nothing AndAlso Not DoneCables.Contains(ca) Then
                             TargetNode = csNode_c
                             CableUnassigned += ca.CableLength
                         End If
