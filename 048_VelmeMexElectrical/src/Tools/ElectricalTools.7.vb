@@ -193,6 +193,7 @@ Namespace Tools
                     ' With FromCenter set, the original's own point is the centre of the circle.
                     s.InsertionPoint = s.InsertionPoint.Polar(Angle.DToR(parameters.StartAngle) + alpha * i, parameters.Radius)
                     s.InsertionPoint3D = s.InsertionPoint3D.Polar(Angle.DToR(parameters.StartAngle) + alpha * i, parameters.Radius)
+                    s.UpdateGeometry(Nothing)
 
                     changes.Add(UndoableChange.AddToList(ElementObject:=s,
                                                          List:=Building.Elements,
