@@ -377,6 +377,8 @@ Public Class PV_StringTool
 		If _ContextMenuIsVisible Then Return
 		If e.Button = MouseButtons.Right Then Return
 
+		If ViewAction Then Return
+
 		If Mode = ToolMode.MovePanel Then mouseDownPoint = GetCurrentPoint()
 	End Sub
 
@@ -484,8 +486,9 @@ Public Class PV_StringTool
 
 
 	Public Shared Sub ShowOutput(pvstring As PVStringFloorPlan)
-		Dim frm As New frmPVOutput(pvstring)
-		frm.ShowDialog()
+		Using frm As New frmPVOutput(pvstring)
+			frm.ShowDialog()
+		End Using
 	End Sub
 
 	Public Shared Sub ProduceReport(pvString As PVStringFloorPlan, project As ElectricalProject, openAfterProduction As Boolean)
