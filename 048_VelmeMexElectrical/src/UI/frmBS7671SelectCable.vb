@@ -683,59 +683,63 @@ Public Class frmBS7671SelectCable
             If selectedItem Is Nothing Then selectedItem = items(items.Count - 1)
         Next
 
-        Dim f As New frmSelectFromList($"BS 7671, {_Cable.Grouping.ReferenceMethod}, {_Controls.GetString("SelectInstallationMethodItemNo")}", items, False, "")
-        f.SetSelected(New List(Of frmSelectFromList.ListItem) From {selectedItem})
+        Using f As New frmSelectFromList($"BS 7671, {_Cable.Grouping.ReferenceMethod}, {_Controls.GetString("SelectInstallationMethodItemNo")}", items, False, "")
+            f.SetSelected(New List(Of frmSelectFromList.ListItem) From {selectedItem})
 
-        If f.ShowDialog() = DialogResult.OK AndAlso f.SelectedItems.Count > 0 Then
-            ' IDs were built with no.ToString, so CInt returns the item number.
-            Dim no = CInt(f.SelectedItems(0).ID)
-            Dim cmd = New Command(New UndoableChange(_Grouping, "InstallationMethodItemNo", no, _Grouping.InstallationMethodItemNo, Nothing, ""), "", Nothing, Nothing)
-            _UndoController.AddExecute(cmd)
-            _Cable.CalculateCable(True, False)
-            UpdateControls()
-        End If
+            If f.ShowDialog() = DialogResult.OK AndAlso f.SelectedItems.Count > 0 Then
+                ' IDs were built with no.ToString, so CInt returns the item number.
+                Dim no = CInt(f.SelectedItems(0).ID)
+                Dim cmd = New Command(New UndoableChange(_Grouping, "InstallationMethodItemNo", no, _Grouping.InstallationMethodItemNo, Nothing, ""), "", Nothing, Nothing)
+                _UndoController.AddExecute(cmd)
+                _Cable.CalculateCable(True, False)
+                UpdateControls()
+            End If
+        End Using
 
     End Sub
 
     Private Sub BtnHarmonicCurrent_Click(sender As Object, e As EventArgs) Handles BtnHarmonicCurrent.Click
-        Dim fm As New frmThirdHarmonicPercent(_Grouping.ThirdHarmonicPercent, _Cable.Ib, 1.0)
-        If fm.ShowDialog() = DialogResult.OK Then
-            Dim cmd As New Command
-            cmd.Changes.Add(New UndoableChange(_Grouping, "ThirdHarmonicPercent", fm.ThirdHarmonicPercent, _Grouping.ThirdHarmonicPercent, Nothing, ""))
-            _UndoController.AddExecute(cmd)
-            _Cable.CalculateCable(True, False)
-            UpdateControls()
-        End If
+        Using fm As New frmThirdHarmonicPercent(_Grouping.ThirdHarmonicPercent, _Cable.Ib, 1.0)
+            If fm.ShowDialog() = DialogResult.OK Then
+                Dim cmd As New Command
+                cmd.Changes.Add(New UndoableChange(_Grouping, "ThirdHarmonicPercent", fm.ThirdHarmonicPercent, _Grouping.ThirdHarmonicPercent, Nothing, ""))
+                _UndoController.AddExecute(cmd)
+                _Cable.CalculateCable(True, False)
+                UpdateControls()
+            End If
+        End Using
 
     End Sub
 
     Private Sub BtnSelectPE_Click(sender As Object, e As EventArgs) Handles BtnSelectPE.Click
-        Dim f As New frmBS7671SelectProtectiveEarthingConductor(_Cable)
-        If f.ShowDialog() = DialogResult.OK Then
-            ' The PE dialog applies its own changes. They are recorded here so that Cancel in this
-            ' dialog reverts them as well.
-            _UndoController.Add(New Command(f.GetChanges, "", Nothing, Nothing))
-            _Cable.CalculateCable(True, False)
-            UpdateControls()
-        End If
+        Using f As New frmBS7671SelectProtectiveEarthingConductor(_Cable)
+            If f.ShowDialog() = DialogResult.OK Then
+                ' The PE dialog applies its own changes. They are recorded here so that Cancel in this
+                ' dialog reverts them as well.
+                _UndoController.Add(New Command(f.GetChanges, "", Nothing, Nothing))
+                _Cable.CalculateCable(True, False)
+                UpdateControls()
+            End If
+        End Using
     End Sub
 
     Private Sub ButtonLib_Click(sender As Object, e As EventArgs) Handles ButtonLib.Click
         Dim NodeType As NodeTypeID = _Cable.Circuit.Pinakas.NodeVoltageType
-        Dim frm As New frmSelectCableType(NodeType)
-        If frm.ShowDialog = DialogResult.OK Then
-            ' Combo refill must not trigger UpdateControls. The type is then matched by guid,
-            ' because the favourites are reloaded as new instances.
-            _lChangeByCode = True
-            FillComboBoxes()
-            _lChangeByCode = False
-            For Each Item As XComboItem In CbCableTypes.Items
-                If CType(Item.Item, CableType).guid.ToString = frm.SelectedCableType.guid.ToString Then
-                    CbCableTypes.SelectedItem = Item
-                    Exit For
-                End If
-            Next
-        End If
+        Using frm As New frmSelectCableType(NodeType)
+            If frm.ShowDialog = DialogResult.OK Then
+                ' Combo refill must not trigger UpdateControls. The type is then matched by guid,
+                ' because the favourites are reloaded as new instances.
+                _lChangeByCode = True
+                FillComboBoxes()
+                _lChangeByCode = False
+                For Each Item As XComboItem In CbCableTypes.Items
+                    If CType(Item.Item, CableType).guid.ToString = frm.SelectedCableType.guid.ToString Then
+                        CbCableTypes.SelectedItem = Item
+                        Exit For
+                    End If
+                Next
+            End If
+        End Using
 
     End Sub
 
