@@ -110,8 +110,8 @@ Public Class frmBS7671SelectProtectiveEarthingConductor
             End If
         Next
 
-        ' With no favorites and no current cable the list is empty and Items(0) throws.
-        If CbCableTypes.SelectedItem Is Nothing Then
+        ' With no favorites and no current cable the list is empty and nothing is selected.
+        If CbCableTypes.SelectedItem Is Nothing AndAlso CbCableTypes.Items.Count > 0 Then
             CbCableTypes.SelectedItem = CbCableTypes.Items.Item(0)
         End If
     End Sub
