@@ -27,10 +27,10 @@ Public Class frmCalculateAndCheckProject
     Public Sub New(pPCNode As Elements.DistributionNode, electricalSettings As Settings)
         InitializeComponent()
         _PPCNode = pPCNode
-        SetIcons()
         _ES = electricalSettings
         _Controls = New XControlList(Me, String.Format("electrical\{0}", Name), False)
         _Controls.Localize(VelmeMex.Applications.Application.Current.Language)
+        SetIcons()
 
         LabelMessage.Text = ""
 
@@ -244,7 +244,7 @@ Public Class frmCalculateAndCheckProject
         If c IsNot Nothing AndAlso c.Load.LoadType = LoadTypes.Lighting Then
             limitDU = _ES.DUmaxTotal_light
         End If
-        Dim _Message As String = Strings("CableDUGreaterThanLimit").Replace("@", c.Name).Replace("#1", c.Cable.DUtotal.ToString("N2")).Replace("#1", limitDU.ToString("N2"))
+        Dim _Message As String = Strings("CableDUGreaterThanLimit").Replace("@", c.Name).Replace("#1", c.Cable.DUtotal.ToString("N2")).Replace("#2", limitDU.ToString("N2"))
         Dim _Warning As New Warning(_Message, Warning.Issues.CableDUGreaterThanLimit, c.Pinakas, c, Nothing)
         _Warnings.Add(_Warning)
     End Sub
