@@ -200,7 +200,7 @@ Public Class frmEditMaterialProperties
         ' time so they are not stacked.
         If Not _init Then
             Applications.WindowsForms.Controls.AddCaptionLabel(Strings("%%Typical Image%%"), SplitPictureAndSymbol.Panel1, PictureBoxMaterial)
-            Applications.WindowsForms.Controls.AddCaptionLabel(Strings("OnelineSymbol"), SplitPictureAndSymbol.Panel2, PictureBoxMaterial)
+            Applications.WindowsForms.Controls.AddCaptionLabel(Strings("OnelineSymbol"), SplitPictureAndSymbol.Panel2, VD)
             Applications.WindowsForms.Controls.AddCaptionLabel(Strings("AccessoriesList"), SplitAccessories.Panel1, MyTree)
             Applications.WindowsForms.Controls.AddCaptionLabel(Strings("AccessoryImage"), SplitAccessories.Panel2, PictureBoxAccessory)
         End If
@@ -324,7 +324,7 @@ Public Class frmEditMaterialProperties
                 If ActiveCircuit.Role = Circuit.Roles.Incomer Then
                     lblWarning1.Visible = (Me.In < ActiveCircuit.Pinakas.Imax)
                     If Me.In < ActiveCircuit.Pinakas.Imax Then
-                        lblWarning1.Text = $"{Me.In:N1}>{ActiveCircuit.Pinakas.Imax:N1}{vbCrLf}{Me.Strings("Warning_In_less_Imax")}"
+                        lblWarning1.Text = $"{Me.In:N1}<{ActiveCircuit.Pinakas.Imax:N1}{vbCrLf}{Me.Strings("Warning_In_less_Imax")}"
                     End If
                 Else
                     ' Feeder rule Ib <= In <= Iz, with Iz taking the text when both fail. With Ib
@@ -623,9 +623,9 @@ Public Class frmEditMaterialProperties
             _Sketcher = New Singleline(New Drawings.Document(VD.ActiveDocument), New VelmeMex.Electrical.Settings, Singleline.FormatModes.SplitInForms)
         End If
 
-        LoadMyTree()
         ' Detaching first keeps the handler from piling up when Load runs on each opening.
         RemoveHandler MyTree.AfterCheck, AddressOf MyTree_AfterCheck
+        LoadMyTree()
         AddHandler MyTree.AfterCheck, AddressOf MyTree_AfterCheck
 
         'Load  ProtectiveDeviceGroup_CB
@@ -800,7 +800,9 @@ Public Class frmEditMaterialProperties
                     Label_Ib.Text = $"Ib={ActiveCircuit.Ib:N1} A"
                     Dim ib_min As Double = ActiveCircuit.Ib * Material.Ib_Factor
                     Label_In_min.Text = $"= In,min={ib_min:N1} A"
-                    Label_In.Text = $"==> In ={ActiveMaterial.LibMaterialDetails.RatedValue:N1} A"
+                    If ActiveMaterial.LibMaterialDetails IsNot Nothing Then
+                        Label_In.Text = $"==> In ={ActiveMaterial.LibMaterialDetails.RatedValue:N1} A"
+                    End If
                 End If
                 GridDetails.ActivateGridRow(ActiveMaterial.LibMaterialDetails)
                 GridDetails.SetSelectedRows(New List(Of Object) From {ActiveMaterial.LibMaterialDetails})
