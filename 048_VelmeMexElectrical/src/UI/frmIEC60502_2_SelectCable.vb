@@ -447,24 +447,25 @@ Public Class frmIEC60502_2_SelectCable
 
         Dim nodetype As NodeTypeID = _Cable.Circuit.Pinakas.NodeVoltageType
 
-        Dim frm As New Libraries.UI.frmSelectCableType(nodetype)
+        Using frm As New Libraries.UI.frmSelectCableType(nodetype)
 
-        If frm.ShowDialog = DialogResult.OK Then
-            ' Stops UpdateControls from running while the combo items are rebuilt.
-            _lChangeByCode = True
-            FillComboBoxes()
-            _lChangeByCode = False
+            If frm.ShowDialog = DialogResult.OK Then
+                ' Stops UpdateControls from running while the combo items are rebuilt.
+                _lChangeByCode = True
+                FillComboBoxes()
+                _lChangeByCode = False
 
-            For Each ct As XComboItem In CbCableTypes.Items
-                ' Matched by guid, so an instance other than the one in the list still selects its
-                ' entry.
-                If CType(ct.Item, Libraries.CableType).guid.ToString = frm.SelectedCableType.guid.ToString Then
-                    CbCableTypes.SelectedItem = ct
-                    Exit For
-                End If
+                For Each ct As XComboItem In CbCableTypes.Items
+                    ' Matched by guid, so an instance other than the one in the list still selects its
+                    ' entry.
+                    If CType(ct.Item, Libraries.CableType).guid.ToString = frm.SelectedCableType.guid.ToString Then
+                        CbCableTypes.SelectedItem = ct
+                        Exit For
+                    End If
 
-            Next
-        End If
+                Next
+            End If
+        End Using
 
     End Sub
 
