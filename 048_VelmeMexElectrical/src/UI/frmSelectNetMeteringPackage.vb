@@ -19,9 +19,13 @@ Public Class frmSelectNetMeteringPackage
     Private _pnlLibNetMeteringPackages As VelmeMex.Electrical.Libraries.UI.pnlLibNetMeteringPackages
     ''' <summary>
     ''' Overloads, not Overrides: calling ShowDialog through a Form reference skips panel creation.
-    ''' Each call adds a new panel to Panel1.
+    ''' Each call replaces the panel in Panel1 with a new one.
     ''' </summary>
     Public Overloads Function ShowDialog() As DialogResult
+        If _pnlLibNetMeteringPackages IsNot Nothing Then
+            Me.Panel1.Controls.Remove(_pnlLibNetMeteringPackages)
+            _pnlLibNetMeteringPackages.Dispose()
+        End If
         _pnlLibNetMeteringPackages = New pnlLibNetMeteringPackages(_units, True)
         _pnlLibNetMeteringPackages.Show()
         _pnlLibNetMeteringPackages.Dock = Windows.Forms.DockStyle.Fill
