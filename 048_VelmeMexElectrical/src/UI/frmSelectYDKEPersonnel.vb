@@ -18,9 +18,13 @@ Public Class frmSelectYDKEPersonnel
     Private _pnlLibYDKEPersonnel As pnlLibYDKEPersonnel_OLD
     ''' <summary>
     ''' Overloads, not Overrides: calling ShowDialog through a Form reference skips panel creation.
-    ''' Each call adds a new panel to Panel1.
+    ''' Each call replaces the panel in Panel1 with a new one.
     ''' </summary>
     Public Overloads Function ShowDialog() As DialogResult
+        If _pnlLibYDKEPersonnel IsNot Nothing Then
+            Me.Panel1.Controls.Remove(_pnlLibYDKEPersonnel)
+            _pnlLibYDKEPersonnel.Dispose()
+        End If
         _pnlLibYDKEPersonnel = New pnlLibYDKEPersonnel_OLD(True)
         _pnlLibYDKEPersonnel.Show()
         _pnlLibYDKEPersonnel.Dock = Windows.Forms.DockStyle.Fill
