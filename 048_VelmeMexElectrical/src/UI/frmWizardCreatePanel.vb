@@ -776,22 +776,28 @@ Public Class frmWizardCreatePanel
         Select Case Elec_Settings.Standard
             Case ElectricalStandard.HD384
                 myFrmSelectcable = New frmHD384SelectCable(MidPhinakas.IncomerCable, Elec_Settings)
-                If myFrmSelectcable.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Else
-                    Exit Sub
-                End If
+                Using myFrmSelectcable
+                    If myFrmSelectcable.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    Else
+                        Exit Sub
+                    End If
+                End Using
             Case ElectricalStandard.IEC60364, ElectricalStandard.ELOT60364
                 myFrmSelectcableeng = New frmIEC60364SelectCable(MidPhinakas.IncomerCable, Elec_Settings)
-                If myFrmSelectcableeng.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Else
-                    Exit Sub
-                End If
+                Using myFrmSelectcableeng
+                    If myFrmSelectcableeng.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    Else
+                        Exit Sub
+                    End If
+                End Using
             Case ElectricalStandard.BS7671
                 myFrmSelectcableuk = New frmBS7671SelectCable(MidPhinakas.IncomerCable, Elec_Settings)
-                If myFrmSelectcableuk.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Else
-                    Exit Sub
-                End If
+                Using myFrmSelectcableuk
+                    If myFrmSelectcableuk.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    Else
+                        Exit Sub
+                    End If
+                End Using
         End Select
 
 
