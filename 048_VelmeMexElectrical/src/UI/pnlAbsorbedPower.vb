@@ -273,6 +273,7 @@ Public Class pnlAbsorbedPower
                 ' project name before the extension is added.
                 Dim filename = RemoveBadCharactersFromFileName($"{Doc.Title} {ActiveProject.Name}") + ".pdf"
                 result = Dialogs.SaveFileAs("", ActiveProject.PriorityExportFolder, filename, "PDF Files (*.pdf)|*.pdf")
+                If String.IsNullOrWhiteSpace(result) Then Exit Select
                 Dim converter = New PDFConverter(License.Instance.WatermarkText1, PDFConverter.Modes.Normal, PdfAType.None)
                 ' The path returned by WritePdf replaces the chosen one. A blank result is treated
                 ' as a failed export.
