@@ -52,6 +52,7 @@ Partial Public Class pnlCircuits
                         ' branches copy e.Row.Appearance.BackColor. Reordering would reset cells
                         ' to a stale colour.
                         e.Row.Appearance.BackColor = Color.AntiqueWhite
+                        e.Row.Cells("Circuit.Load.Name").Appearance.BackColor = e.Row.Appearance.BackColor
                     Else
                         ' A sub-panel load with no SubNode stays editable, and its name is marked
                         ' gold.
@@ -61,6 +62,7 @@ Partial Public Class pnlCircuits
                 Else
                     e.Row.Activation = Activation.AllowEdit
                     e.Row.Appearance.BackColor = Color.Transparent
+                    e.Row.Cells("Circuit.Load.Name").Appearance.BackColor = e.Row.Appearance.BackColor
                 End If
 
                 'CABLE FORM MANUALLY OVERRIDDEN
@@ -77,6 +79,10 @@ Partial Public Class pnlCircuits
                 If ckt.Cable.InManuallyFlag Then
                     e.Row.Cells("Circuit.I1").Appearance.BackColor = Color.Yellow
                     e.Row.Cells("Circuit.I1").ActiveAppearance.BackColor = Color.Yellow
+                    e.Row.Cells("Circuit.Cable.Ib").Appearance.BackColor = e.Row.Appearance.BackColor
+                    e.Row.Cells("Circuit.Cable.Ib").ActiveAppearance.BackColor = e.Row.Appearance.BackColor
+                    e.Row.Cells("Circuit.Cable.Iz").Appearance.BackColor = e.Row.Appearance.BackColor
+                    e.Row.Cells("Circuit.Cable.Iz").ActiveAppearance.BackColor = e.Row.Appearance.BackColor
                     ' With In set manually, Ib above I1 is marked first. Because of ElseIf, the Iz
                     ' below InUser check runs only when Ib is not above I1, so at most one of the
                     ' two is marked.
@@ -249,12 +255,14 @@ Partial Public Class pnlCircuits
                     _pnlDistribution.miniVD.TabText = String.Format("{0}, {1}", ActiveCircuit, Me("MiniVDTabText"))
                     ' The Greek installation method letter is shown only under ELOT60364 with IEC
                     ' 60364 grouping. Otherwise the reference method text is used as it is.
-                    If Not _ES.Standard = ElectricalStandard.ELOT60364 OrElse Not TypeOf ActiveCircuit.Cable.Grouping Is GroupingIEC60364 Then
-                        Label1.Text = ActiveCircuit.Cable.Grouping.ReferenceMethod
-                    Else
-                        Dim grp = CType(ActiveCircuit.Cable.Grouping, GroupingIEC60364)
-                        Dim installationMethod As String = GroupingIEC60364.GetInstallationMethodGreekLetter(grp.InstallationMethod)
-                        Label1.Text = String.Format("{0} : {1}", SimpleLocalization.L("Reference Method", "Πρότυπη μέθοδος"), installationMethod)
+                    If ActiveCircuit IsNot Nothing Then
+                        If Not _ES.Standard = ElectricalStandard.ELOT60364 OrElse Not TypeOf ActiveCircuit.Cable.Grouping Is GroupingIEC60364 Then
+                            Label1.Text = ActiveCircuit.Cable.Grouping.ReferenceMethod
+                        Else
+                            Dim grp = CType(ActiveCircuit.Cable.Grouping, GroupingIEC60364)
+                            Dim installationMethod As String = GroupingIEC60364.GetInstallationMethodGreekLetter(grp.InstallationMethod)
+                            Label1.Text = String.Format("{0} : {1}", SimpleLocalization.L("Reference Method", "Πρότυπη μέθοδος"), installationMethod)
+                        End If
                     End If
                 Case TypeOf CType(sender, UltraGrid).ActiveRow.ListObject Is CircuitGroupRow
                     _Controls.SetDatasource(ActiveAndSelectedCircuits, "Circuits")
@@ -350,6 +358,7 @@ Partial Public Class pnlCircuits
         If GridCircuits.ActiveRow Is Nothing Then GoTo Tendx
         If GridCircuits.ActiveRow.IsDataRow = False Then GoTo Tendx
         If DBGrid2Aux.ActiveRow Is Nothing Then GoTo Tendx
+        If ActiveCircuit Is Nothing Then GoTo Tendx
 
         ' An entry is being used from the autosuggest list for the active column
 
