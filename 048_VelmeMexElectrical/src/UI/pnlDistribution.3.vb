@@ -204,6 +204,7 @@ Partial Public Class pnlDistribution
                 If ActivePinakas Is Nothing Then Return False
                 Dim frmHistory As Form = New frmEditModificationHistory(ActivePinakas.ModificationHistory, ActivePinakas.Name)
                 frmHistory.ShowDialog()
+                frmHistory.Dispose()
                 RaiseEvent DataChanged(Nothing, Me)
                 GraphicInterface.UpdateControls()
 
@@ -228,6 +229,7 @@ Partial Public Class pnlDistribution
             Case "calculateproject"
                 Dim frmCalculate As New frmCalculateAndCheckProject(Project.PPCNode, Project.ElectricalSettings)
                 frmCalculate.ShowDialog()
+                frmCalculate.Dispose()
                 Dim oCalcTag As Object
                 RaiseEvent DataChanged(Nothing, Me)
                 ActiveIDistributionControl.UpdateControls()
