@@ -317,9 +317,11 @@ Partial Public Class pnlDistribution
             ActivePinakas.CalculateCircuits(True)
         End If
         ' Every key is forwarded to the active sub-view, including keys already handled above.
-        ' ActiveInterface must be non-null and implement IHasToolSet here, or the cast or call
+        ' When ActiveInterface is set, it must implement IHasToolSet here, or the cast
         ' throws.
-        CType(ActiveInterface, IHasToolSet).UpdateMyToolset(ToolKey, e)
+        If ActiveInterface IsNot Nothing Then
+            CType(ActiveInterface, IHasToolSet).UpdateMyToolset(ToolKey, e)
+        End If
     End Sub
 
 End Class
