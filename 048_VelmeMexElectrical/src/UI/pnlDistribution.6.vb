@@ -278,7 +278,7 @@ Partial Public Class pnlDistribution
 
                 If Project.Building.Floors.Count = 1 Then AddedNode.Floor = Project.Building.Floors(0)
 
-                UndoDescription = "UndoAddPanel : " + AddedNode.Name
+                UndoDescription = String.Format("{0}{1}", Me("UndoAddPanel"), AddedNode.Name)
                 DescriptionText = "SubPanel"
             Case "addtransformerhv", "addtransformerlv"
                 ' The parent's output voltage is divided by 1000. An output of 20000 gives 20.
@@ -310,7 +310,7 @@ Partial Public Class pnlDistribution
             If AddedCct IsNot Nothing Then Changes.Add(UndoableChange.AddToList(AddedCct, AddedCct.ParentBusBar.BusBarElements))
 
         End If
-        EC = New ElementCommand(Changes, String.Format("{0}{1}", Me("UndoAddPanel"), AddedNode.Name), ActiveNode, AddedNode, ActiveBusBarElement, SelectedBusBarElements, ActiveBusBarElement, False)
+        EC = New ElementCommand(Changes, UndoDescription, ActiveNode, AddedNode, ActiveBusBarElement, SelectedBusBarElements, ActiveBusBarElement, False)
         EC.ActiveInterface = ActiveIDistributionControl
         EC.ReloadPanels = True
         EC.RecalculatePinakas = True
