@@ -312,11 +312,11 @@ Partial Public Class pnlDistribution
 
                 ' search for material and false the exclamation point 
                 For Each circ In bb.GetCircuits
-                    changes.AddRange(UnlinkSymbolCables(bb, False))
+                    changes.AddRange(UnlinkSymbolCables(circ, False))
                 Next
 
             Next
-            Dim cmd = New ElementCommand(changes, String.Format("{0} ({1})", Me.Item("strCutBusBar"), BusBars.Count))
+            Dim cmd = New ElementCommand(changes, String.Format("{0} ({1})", Me.Item("strCutBusBar"), lCopyBusBarList.Count))
             cmd.ActiveNodeBeforeExecution = ActivePinakas
             cmd.ActiveNodeAfterExecution = ActivePinakas
             cmd.ActiveBusbarElementBeforeExecution = ActiveBusBarElement()
