@@ -233,10 +233,10 @@ Partial Public Class pnlDistribution
 						If m.LibMaterialDetails IsNot Nothing Then
 							' The manual detail is carried over by position. The index of the
 							' current detail in the current library material is used to pick an
-							' entry from the alternative, so the alternative must list at least as
-							' many details in matching order.
+							' entry from the alternative. If there is no entry at that position,
+							' the detail is not carried over.
 							Dim MyCurrentMaterialIndex As Integer = m.LibMaterial.MaterialDetails.IndexOf(m.LibMaterialDetails)
-							MyChangesList.Add(New Undo.UndoableChange(m, NameOf(m.LibMaterialDetails), mNew.MaterialDetails.Item(MyCurrentMaterialIndex), m.LibMaterialDetails))
+							If MyCurrentMaterialIndex >= 0 AndAlso MyCurrentMaterialIndex < mNew.MaterialDetails.Count Then MyChangesList.Add(New Undo.UndoableChange(m, NameOf(m.LibMaterialDetails), mNew.MaterialDetails.Item(MyCurrentMaterialIndex), m.LibMaterialDetails))
 						End If
 					End If
 				Next
@@ -392,6 +392,7 @@ Partial Public Class pnlDistribution
 
 	Private Sub cmnuMaterialDataSheet_Click(sender As Object, e As EventArgs) Handles cmnuMaterialDataSheet.Click
 		Dim MyList = Project.ElectricalSettings.MaterialsManufacturer
+		If ActiveMaterial.LibMaterialDetails Is Nothing Then Exit Sub
 
 		Dim ProductNo As String = ActiveMaterial.LibMaterialDetails.ProductNO(MyList)
 		Dim url = ActiveMaterial.LibMaterialDetails.ProductDataSheet(MyList)
