@@ -105,15 +105,18 @@ Partial Public Class pnlElectricalCable
         _Pin.IncomerCable.Grouping = _Project.ElectricalSettings.DefaultGrouping
         Select Case _Project.ElectricalSettings.Standard
             Case ElectricalStandard.HD384
-                Dim frm As New frmHD384SelectCable(_Pin.IncomerCable, _Project.ElectricalSettings)
-                ' Cancelling any dialog leaves before a change is raised.
-                If frm.ShowDialog() <> DialogResult.OK Then Exit Sub
+                Using frm As New frmHD384SelectCable(_Pin.IncomerCable, _Project.ElectricalSettings)
+                    ' Cancelling any dialog leaves before a change is raised.
+                    If frm.ShowDialog() <> DialogResult.OK Then Exit Sub
+                End Using
             Case ElectricalStandard.IEC60364, ElectricalStandard.ELOT60364
-                Dim frm As New frmIEC60364SelectCable(_Pin.IncomerCable, _Project.ElectricalSettings)
-                If frm.ShowDialog() <> DialogResult.OK Then Exit Sub
+                Using frm As New frmIEC60364SelectCable(_Pin.IncomerCable, _Project.ElectricalSettings)
+                    If frm.ShowDialog() <> DialogResult.OK Then Exit Sub
+                End Using
             Case ElectricalStandard.BS7671
-                Dim frm As New frmBS7671SelectCable(_Pin.IncomerCable, _Project.ElectricalSettings)
-                If frm.ShowDialog() <> DialogResult.OK Then Exit Sub
+                Using frm As New frmBS7671SelectCable(_Pin.IncomerCable, _Project.ElectricalSettings)
+                    If frm.ShowDialog() <> DialogResult.OK Then Exit Sub
+                End Using
         End Select
 
         Dim changes As New List(Of UndoableChange)
@@ -128,11 +131,13 @@ Partial Public Class pnlElectricalCable
     End Sub
 
     Private Sub ButtonShowListOf16mmCables_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim pnl As New pnlListOfCablesWithCrossSectionMoreThan16(_Project)
-        Dim image As String = "Common\cable16.png"
-        Dim header As String = "Διατομές αγωγών μονο-πολικών και τετρα-πολικών τρι-φασικών καλωδίων με διατομή S > 16mm²"
-        Dim frm As New frmGenericDialog(SimpleLocalization.L("Conductor cross-section of 3-phase 1-core and 4-cores cables with cross-section S > 16mm²", header), image, pnl, "Greek")
-        frm.ShowDialog()
+        Using pnl As New pnlListOfCablesWithCrossSectionMoreThan16(_Project)
+            Dim image As String = "Common\cable16.png"
+            Dim header As String = "Διατομές αγωγών μονο-πολικών και τετρα-πολικών τρι-φασικών καλωδίων με διατομή S > 16mm²"
+            Using frm As New frmGenericDialog(SimpleLocalization.L("Conductor cross-section of 3-phase 1-core and 4-cores cables with cross-section S > 16mm²", header), image, pnl, "Greek")
+                frm.ShowDialog()
+            End Using
+        End Using
     End Sub
 #End Region
 
