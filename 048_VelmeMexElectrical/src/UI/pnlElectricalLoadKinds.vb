@@ -206,6 +206,7 @@ Public Class pnlElectricalLoadKinds
                         ' Taken before the removal, so the selection can return to the same
                         ' position afterwards.
                         Dim rowidx As Integer = GridLoadGroups.ActiveRow.Index
+                        Dim parentRows As RowsCollection = GridLoadGroups.ActiveRow.ParentCollection
                         Dim command As New List(Of Undo.UndoableChange)
                         ' The removal and the change of each affected load's "Kind" go into one
                         ' command, so a single undo reverts them together.
@@ -218,7 +219,7 @@ Public Class pnlElectricalLoadKinds
                         RaiseEvent DataChanged(crcmd, Me)
                         ' The index is clamped to the new last row: deleting index 4 of 5 rows
                         ' leaves 4 rows and activates index 3. It is skipped when no rows remain.
-                        If GridLoadGroups.Rows.Count > 0 Then GridLoadGroups.ActiveRow = GridLoadGroups.Rows(Math.Min(rowidx, GridLoadGroups.Rows.Count - 1))
+                        If parentRows.Count > 0 Then GridLoadGroups.ActiveRow = parentRows(Math.Min(rowidx, parentRows.Count - 1))
                     End If
 
                 End If
