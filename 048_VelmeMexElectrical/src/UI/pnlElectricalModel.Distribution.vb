@@ -27,7 +27,7 @@ Namespace UI
         Private Function DeleteUPS(ups As UPS) As List(Of VelmeMex.Undo.UndoableChange)
             Dim UndoableChanges As New List(Of VelmeMex.Undo.UndoableChange)
             If ups.Circuit IsNot Nothing Then
-                UndoableChanges.Add(New VelmeMex.Undo.UndoableChange(ups, "Pinakas", Nothing, ActiveUPS.Pinakas, Nothing))
+                UndoableChanges.Add(New VelmeMex.Undo.UndoableChange(ups, "Pinakas", Nothing, ups.Pinakas, Nothing))
                 UndoableChanges.Add(VelmeMex.Undo.UndoableChange.RemoveFromList(ups.Circuit, ups.Pinakas.ExtraIncomerCircuits, Nothing))
             End If
             UndoableChanges.Add(VelmeMex.Undo.UndoableChange.RemoveFromList(ups, Project.UninterruptedPowerSources, Nothing))
@@ -44,12 +44,12 @@ Namespace UI
             For Each inverters As Elements.Inverter In Project.SolarPowerSources
                 inverters.SubNodes.ToList().ForEach(Sub(x)
                                                         If x.GetType Is GetType(Elements.Battery) Then
-                                                            ' This reads the single character after "BAT" from
+                                                            ' This reads the number after "BAT" from
                                                             ' every battery on every inverter. For example, BAT1
                                                             ' and BAT3 give 3, so the new battery is BAT4. With
                                                             ' no batteries, i stays 0 and the first one is BAT1.
                                                             ' Only the exact Battery type is matched.
-                                                            i = CInt(System.Math.Max(i, CInt(CType(x, Elements.Battery).Name.Substring(3, 1))))
+                                                            i = CInt(System.Math.Max(i, CInt(CType(x, Elements.Battery).ShortName.Substring(3))))
                                                         End If
                                                     End Sub)
             Next
@@ -79,7 +79,11 @@ Namespace UI
                 End If
             End If
             ' The name comes from the count. For example, with two inverters the new one is INV3.
+            ' If that name is already taken, the next free number is used.
             Dim INVCount As Integer = Project.SolarPowerSources.Count + 1
+            Do While Project.SolarPowerSources.Cast(Of Elements.Inverter)().Any(Function(s) s.ShortName = $"INV{INVCount}")
+                INVCount += 1
+            Loop
             Dim INVName As String = $"INV{INVCount}"
             Dim InverterName As String = $"{Me("Inverter")} {INVName}"
             Dim inverter As New Elements.Inverter(Project.ElectricalSettings, Nothing, INVName, InverterName)
@@ -152,7 +156,7 @@ Namespace UI
                 UndoableChanges.Add(VelmeMex.Undo.UndoableChange.RemoveFromList(inv.Circuit, inv.Pinakas.ExtraIncomerCircuits, Nothing))
             End If
 
-            UndoableChanges.Add(VelmeMex.Undo.UndoableChange.RemoveFromList(ActiveInverter, Project.SolarPowerSources, Nothing))
+            UndoableChanges.Add(VelmeMex.Undo.UndoableChange.RemoveFromList(inv, Project.SolarPowerSources, Nothing))
             Return UndoableChanges
         End Function
 #End Region
