@@ -475,6 +475,7 @@ Partial Class pnlElectricalSurgeProtection
         '
         Me.NumericUpDown2.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.NumericUpDown2.DecimalPlaces = 2
+        Me.NumericUpDown2.Maximum = Decimal.MaxValue
         Me.NumericUpDown2.Location = New System.Drawing.Point(422, 99)
         Me.NumericUpDown2.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.NumericUpDown2.Name = "NumericUpDown2"
@@ -497,6 +498,7 @@ Partial Class pnlElectricalSurgeProtection
         '
         Me.NumericUpDown3.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.NumericUpDown3.DecimalPlaces = 2
+        Me.NumericUpDown3.Maximum = Decimal.MaxValue
         Me.NumericUpDown3.Location = New System.Drawing.Point(423, 72)
         Me.NumericUpDown3.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.NumericUpDown3.Name = "NumericUpDown3"
@@ -519,6 +521,7 @@ Partial Class pnlElectricalSurgeProtection
         '
         Me.NumericUpDown1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.NumericUpDown1.DecimalPlaces = 2
+        Me.NumericUpDown1.Maximum = Decimal.MaxValue
         Me.NumericUpDown1.Location = New System.Drawing.Point(422, 45)
         Me.NumericUpDown1.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.NumericUpDown1.Name = "NumericUpDown1"
@@ -541,6 +544,7 @@ Partial Class pnlElectricalSurgeProtection
         '
         Me.TextCableLength.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.TextCableLength.DecimalPlaces = 2
+        Me.TextCableLength.Maximum = Decimal.MaxValue
         Me.TextCableLength.Location = New System.Drawing.Point(422, 18)
         Me.TextCableLength.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.TextCableLength.Name = "TextCableLength"
