@@ -271,7 +271,11 @@ Partial Public Class pnlElectricalSurgeProtection
                     If CRL < 1000 Then
                         ' The label text is reset above on every call, so this line is added once
                         ' and does not pile up across repeated updates.
-                        LabelWarningProtectionRequired.Text = $"{LabelWarningProtectionRequired.Text}{vbNewLine}Κρίσιμο Επίπεδο Κινδύνου CRL ≤ 1000"
+                        If Applications.Application.Current.Language = "Greek" Then
+                            LabelWarningProtectionRequired.Text = $"{LabelWarningProtectionRequired.Text}{vbNewLine}Κρίσιμο Επίπεδο Κινδύνου CRL < 1000"
+                        Else
+                            LabelWarningProtectionRequired.Text = $"{LabelWarningProtectionRequired.Text}{vbNewLine}Critical Risk Level CRL < 1000"
+                        End If
                         ' The stored warning was already set from the shorter text above, so it
                         ' has to be written again to include the CRL line.
                         .SurgeProtectionWarning = LabelWarningProtectionRequired.Text
