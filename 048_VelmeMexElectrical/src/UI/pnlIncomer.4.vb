@@ -155,8 +155,8 @@ Namespace UI
             ' The message then depends on what the pinakas hangs from: the project's PPCNode, a
             ' transformer, or nothing recognised.
             If feeder.Role = Elements.Circuit.Roles.Incomer Then
-                ' With no parent node, neither the label nor the picture is changed, so the
-                ' previous board's text remains.
+                ' With no parent node, the exclamation picture and the unrecognised-source
+                ' warning are shown.
                 If ActivePinakas.ParentNode IsNot Nothing Then
                     If ActivePinakas.ParentNode.Equals(ActiveProject.PPCNode) Then
                         Dim supply As PPCSupply = _ES.PPCSupply
@@ -184,6 +184,9 @@ Namespace UI
                         PictureBox3.Image = VelmeMex.Imaging.Utils.GetImage("Common\exclamation_128_red.png")
                         LabelProtectiveDevice.Text = String.Format("{0}{1}{2}", Strings("LabelWarning3a"), vbCrLf, Strings("LabelWarning3b"))
                     End If
+                Else
+                    PictureBox3.Image = VelmeMex.Imaging.Utils.GetImage("Common\exclamation_128.png")
+                    LabelProtectiveDevice.Text = String.Format("{0}{1}{2}", Strings("LabelWarning2a"), vbCrLf, Strings("LabelWarning2b"))
                 End If
             Else
                 If feeder.OvercurrentMaterial IsNot Nothing Then
@@ -344,9 +347,8 @@ Namespace UI
             GroupSPDBasicData.Visible = hasSPD
             GroupSPDInstallation.Visible = hasSPD
             GroupSPDBackupProtection.Visible = hasSPD
-            ' Indexing (0) requires at least one main low-voltage pinakas under PPCNode, or this
-            ' throws.
-            Dim mainPinakas As Elements.Pinakas = ElectricalProject.GetMainLowVoltagePinakes(ActiveProject.PPCNode)(0)
+            ' Nothing when there is no main low-voltage pinakas under PPCNode.
+            Dim mainPinakas As Elements.Pinakas = If(ElectricalProject.GetMainLowVoltagePinakes(ActiveProject.PPCNode).Count > 0, ElectricalProject.GetMainLowVoltagePinakes(ActiveProject.PPCNode)(0), Nothing)
             ' Main low-voltage boards are judged by building location. Every other board is judged
             ' as a sub-board.
             If ElectricalProject.GetMainLowVoltagePinakes(ActiveProject.PPCNode).Contains(ActivePinakas) Then
