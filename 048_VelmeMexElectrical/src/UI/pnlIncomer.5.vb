@@ -348,6 +348,7 @@ Partial Public Class pnlIncomer
                     RaiseEvent DataChanged(bb, Me)
                     Me.HandleUndoRedo("AfterDo", bb)
                 End If
+                sc.Dispose()
 
             Case TypeOf C.Grouping Is GroupingHD384
                 Dim sc As New frmHD384SelectCable(C, Me._ES)
@@ -362,6 +363,7 @@ Partial Public Class pnlIncomer
                     RaiseEvent DataChanged(bb, Me)
                     Me.HandleUndoRedo("AfterDo", bb)
                 End If
+                sc.Dispose()
 
             Case TypeOf C.Grouping Is GroupingIEC60364
                 Dim sc As New frmIEC60364SelectCable(C, Me._ES)
@@ -376,6 +378,7 @@ Partial Public Class pnlIncomer
                     RaiseEvent DataChanged(bb, Me)
                     Me.HandleUndoRedo("AfterDo", bb)
                 End If
+                sc.Dispose()
 
             Case TypeOf C.Grouping Is GroupingBS7671
                 Dim sc As New frmBS7671SelectCable(C, Me._ES)
@@ -390,6 +393,7 @@ Partial Public Class pnlIncomer
                     RaiseEvent DataChanged(bb, Me)
                     Me.HandleUndoRedo("AfterDo", bb)
                 End If
+                sc.Dispose()
 
         End Select
 
@@ -424,6 +428,7 @@ Partial Public Class pnlIncomer
 
         d = New frmCableData(Me.ActivePinakas.IncomerCircuit.Cable, Me._ES.Standard)
         d.ShowDialog()
+        d.Dispose()
 
     End Sub
 
