@@ -181,7 +181,7 @@ Partial Public Class pnlNodeData
                     RaiseEvent DataChanged(DoCHanger, Me)
                     ' The command is raised first and undo bookkeeping follows. Materials, drawing
                     ' and photos are then refreshed from the new material list, in that order.
-                    HandleUndoRedo("afterdo", cmd)
+                    HandleUndoRedo("afterdo", DoCHanger)
 
                     ' Recalculated after the command so that drawing and photos use the new
                     ' materials.
@@ -241,7 +241,9 @@ Partial Public Class pnlNodeData
 
             Case "addmaterial"
                 'EDIT_START(330)
-                If _pnlDistribution.frmLSM.ShowDialog(_ES.MaterialsManufacturer, Nothing, Material.ApplicationsField.Undefined, True, False, New List(Of CategoryMultilingual) From {_pnlDistribution.ActiveMaterial.LibMaterial.Category.VoltageCategory}, MaterialCategory.SelectionModes.DirectlyUsedForCircuits) = DialogResult.OK Then
+                Dim Categories As List(Of CategoryMultilingual) = Nothing
+                If _pnlDistribution.ActiveMaterial IsNot Nothing AndAlso _pnlDistribution.ActiveMaterial.LibMaterial IsNot Nothing Then Categories = New List(Of CategoryMultilingual) From {_pnlDistribution.ActiveMaterial.LibMaterial.Category.VoltageCategory}
+                If _pnlDistribution.frmLSM.ShowDialog(_ES.MaterialsManufacturer, Nothing, Material.ApplicationsField.Undefined, True, False, Categories, MaterialCategory.SelectionModes.DirectlyUsedForCircuits) = DialogResult.OK Then
                     Dim DoCHanger = _pnlDistribution.AddMaterialCommand(ActivePinakas.IncomerCircuit, New SwitchgearMaterial(ActivePinakas.IncomerCircuit, _pnlDistribution.frmLSM.Material, _ES))
                     If Not DoCHanger Is Nothing Then
                         RaiseEvent DataChanged(DoCHanger, Me)
