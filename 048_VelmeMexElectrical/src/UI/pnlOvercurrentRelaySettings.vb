@@ -83,8 +83,8 @@ Public Class pnlOvercurrentRelaySettings
         '
         cbI3Increment.Items.Clear()
         cbI3Increment.Items.Add(New XComboItem("ΔI=1A", 1))
-        cbI3Increment.Items.Add(New XComboItem("ΔI=5A", 10))
-        cbI3Increment.Items.Add(New XComboItem("ΔI=10A", 100))
+        cbI3Increment.Items.Add(New XComboItem("ΔI=5A", 5))
+        cbI3Increment.Items.Add(New XComboItem("ΔI=10A", 10))
         cbI3Increment.SelectedIndex = 0
         '
         With cbt1Increment
