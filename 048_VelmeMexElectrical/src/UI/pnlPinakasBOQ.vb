@@ -136,6 +136,7 @@ Public Class pnlPinakasBOQ
     Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
         Select Case cmd.ToLowerInvariant
             Case "print", "preview", "distribution-pdf", "distribution-print"
+                If ActivePinakas Is Nothing Then Return True
                 Dim oDoc As New VelmeMex.Documents.Document("", VelmeMex.Documents.Template.Reports(), "VelmeMex", "", "", Date.Now, "")
                 ' Licensing decides whether printing is blocked and whether pages carry a
                 ' watermark.
