@@ -129,6 +129,7 @@ Partial Public Class pnlPinakasLOM
         ' cmd must not be Nothing; matching ignores case.
         Select Case cmd.ToLowerInvariant
             Case "print", "preview", "distribution-pdf", "distribution-print"
+                If ActivePinakas Is Nothing Then Exit Select
                 ' Print rights and watermarking follow the current licence restrictions.
                 Dim Doc As New Documents.Document("", Documents.Template.Reports("", Nothing), "VelmeMex", "", "", Now, "", True)
                 Doc.IsPrintRestricted = Not Licensing.License.Instance.Restrictions.CanPrint
