@@ -266,10 +266,11 @@ Public Class pnlPinakasSelectivity
 #Region "Custom Properties"
     Public ReadOnly Property DrawingFileName() As String
         Get
-            ' Requires an active pinakas, since ShortName is read without a null check. With code
+            ' Without an active pinakas the short name part is left empty. With code
             ' "P1" and short name "MAIN" the name is "P1_MAIN_selectivity_check-drawing" before
             ' bad characters are removed.
-            Return FileSystem.RemoveBadCharactersFromFileName(String.Format("{0}_{1}_selectivity_check-drawing", ActiveProject.Code, ActivePinakas.ShortName))
+            Dim pinakas As Pinakas = ActivePinakas
+            Return FileSystem.RemoveBadCharactersFromFileName(String.Format("{0}_{1}_selectivity_check-drawing", ActiveProject.Code, If(pinakas Is Nothing, "", pinakas.ShortName)))
         End Get
     End Property
 
