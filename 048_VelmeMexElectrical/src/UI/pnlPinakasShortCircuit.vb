@@ -139,14 +139,9 @@ Public Class pnlPinakasShortCircuit
 
     Public ReadOnly Property IsControlActive As Boolean Implements IDistributionControl.IsControlActive
         Get
-            Return _IsControlActive
+            Return Me.Visible
         End Get
     End Property
-    ''' <summary>
-    ''' Evaluated once when the instance is created, before InitializeComponent runs. Nothing in
-    ''' this class reassigns it.
-    ''' </summary>
-    Private _IsControlActive As Boolean = Me.Visible
 
     Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean _
         Implements IReceivesActions.Action
