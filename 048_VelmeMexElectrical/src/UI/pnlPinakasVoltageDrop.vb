@@ -107,13 +107,13 @@ Public Class pnlPinakasVoltageDrop
 
     Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
 
-        Return True
+        Return ActivePinakas IsNot Nothing
 
     End Function
 
     Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG
 
-        Return True
+        Return ActivePinakas IsNot Nothing
 
     End Function
 
@@ -297,12 +297,12 @@ Public Class pnlPinakasVoltageDrop
     End Property
 
     ''' <summary>
-    ''' The node is converted to Pinakas without a check. Nothing stays Nothing, but an active node
-    ''' of any other type throws an InvalidCastException here and in every caller.
+    ''' The node is converted to Pinakas with a checked cast. Nothing stays Nothing, and an active
+    ''' node of any other type also gives Nothing.
     ''' </summary>
     Private ReadOnly Property ActivePinakas As Elements.Pinakas
         Get
-            Return ActiveNode
+            Return TryCast(ActiveNode, Elements.Pinakas)
         End Get
     End Property
 
