@@ -66,10 +66,9 @@ Public Class pnlRiser
 
   Public ReadOnly Property IsControlActive As Boolean Implements IDistributionControl.IsControlActive
     Get
-      Return _IsControlActive
+      Return Me.Visible
     End Get
   End Property
-  Private _IsControlActive As Boolean = Me.Visible
 
 
 #End Region
@@ -247,6 +246,7 @@ Public Class pnlRiser
         _pnlDistribution.VdPrint()
 
       Case "distribution-pdf", "distribution-dwg"
+        If ActiveNode Is Nothing Then Exit Select
         Dim FileName As String = DrawingFileName
         Dim FileTypes = If(cmd.ToLowerInvariant = "distribution-dwg", "DWG 2013 (*.dwg)|*.dwg|DWG 2010 (*.dwg)|*.dwg|DWG 2007 (*.dwg)|*.dwg|DWG 2004 (*.dwg)|*.dwg|DWG 2000 (*.dwg)|*.dwg|DWG 12 (*.dwg)|*.dwg|DXF 2013 (*.dxf)|*.dxf|DXF 2010 (*.dxf)|*.dxf|DXF 2004 (*.dxf)|*.dxf|DXF 2000 (*.dxf)|*.dxf|DXF 12 (*.dxf)|*.dxf", "PDF Files (*.pdf)|*.pdf")
         Dim res = vdUtil.Documents.SaveDocumentWithDialog(_pnlDistribution.VdDocument, FileName, ActiveProject.PriorityExportFolder, FileTypes, ActiveProject.ReportSettings.DrawingsDefaultFileType, FileName)
