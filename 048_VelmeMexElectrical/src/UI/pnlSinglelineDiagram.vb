@@ -160,12 +160,28 @@ Partial Public Class pnlSinglelineDiagram
                 Dim settings = New System.Drawing.Printing.PrinterSettings()
                 ' Only the paper name and printer name are taken from the dialog. Landscape is
                 ' always forced on.
-                VD.BaseControl.LayOut.Printer.LandScape = True
-                VD.BaseControl.LayOut.Printer.SelectPaper(pd.PrinterSettings.DefaultPageSettings.PaperSize.PaperName)
-                VD.BaseControl.LayOut.Printer.PrinterName = pd.PrinterSettings.PrinterName
-                VD.BaseControl.LayOut.Printer.PrintExtents()
-                VD.BaseControl.LayOut.Printer.PrintScaleToFit()
-                VD.BaseControl.LayOut.Printer.PrintOut()
+                Dim currentPage = _ActivePage
+                Dim firstPage = _ActivePage
+                Dim lastPage = _ActivePage
+                If pd.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.AllPages Then
+                    firstPage = 1
+                    lastPage = _PageCount
+                ElseIf pd.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.SomePages Then
+                    firstPage = pd.PrinterSettings.FromPage
+                    lastPage = pd.PrinterSettings.ToPage
+                End If
+                For page = firstPage To lastPage
+                    _ActivePage = page
+                    UpdateDrawing()
+                    VD.BaseControl.LayOut.Printer.LandScape = True
+                    VD.BaseControl.LayOut.Printer.SelectPaper(pd.PrinterSettings.DefaultPageSettings.PaperSize.PaperName)
+                    VD.BaseControl.LayOut.Printer.PrinterName = pd.PrinterSettings.PrinterName
+                    VD.BaseControl.LayOut.Printer.PrintExtents()
+                    VD.BaseControl.LayOut.Printer.PrintScaleToFit()
+                    VD.BaseControl.LayOut.Printer.PrintOut()
+                Next
+                _ActivePage = currentPage
+                UpdateDrawing()
             Case "distribution-pdf", "distribution-dwg"
                 ' The suggested name includes the current page and the page count, so each page
                 ' gets its own default file name.
@@ -348,7 +364,7 @@ Partial Public Class pnlSinglelineDiagram
 
                 SinglelineOptions.AddTool(New Toolsets.Button("PreviousPage", _Controls.GetString("ToolPreviousPage"), _Controls.GetString("ToolTipPreviousPage"), "Common\arrow_state_blue_left.png", "Common\arrow_left_24.png", Tool.ToolSize.Medium, "SinglelineNavigation", True, True))
                 SinglelineOptions.AddTool(New Toolsets.Label("PageIndex", "1/1", Nothing, "", Tool.ToolSize.Medium, "SinglelineNavigation"))
-                SinglelineOptions.AddTool(New Toolsets.Button("NextPage", _Controls.GetString("ToolPreviousPage"), _Controls.GetString("ToolTipPreviousPage"), "Common\arrow_state_blue_right.png", "Common\arrow_right_24.png", Tool.ToolSize.Medium, "SinglelineNavigation", True, True))
+                SinglelineOptions.AddTool(New Toolsets.Button("NextPage", _Controls.GetString("ToolNextPage"), _Controls.GetString("ToolTipNextPage"), "Common\arrow_state_blue_right.png", "Common\arrow_right_24.png", Tool.ToolSize.Medium, "SinglelineNavigation", True, True))
 
                 SinglelineOptions.AddTool(New StateButton("AddPinakasDescription", _Controls.GetString("AddPinakasDescription"), _Controls.GetString("ToolTipAddPinakasDescription"), "", "", Tool.ToolSize.SmallMedium, "", Nothing, False))
                 Dim AddLegendButton As New StateButton("AddSinglineSymbolsLegend", _Controls.GetString("ToolAddLegend"), _Controls.GetString("ToolTipAddLegend"), "Common\document_inspector.png", "Common\document_inspector32.png", Tool.ToolSize.Medium, "", Nothing, False)
