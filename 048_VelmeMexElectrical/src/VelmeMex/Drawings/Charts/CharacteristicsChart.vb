@@ -195,7 +195,7 @@ Namespace Global.VelmeMex.Drawings.Charts
             If b = False Then Return Legend.Placements.InsideTopRight
 
             ' Αν έχει τομή το δεξιά-πάνω τεταρτημόριο τότε ψάξ'το πάνω-αριστερά
-            Dim TopLeft As New Geometry.Box(d * 2 + LegendHeight, d, Me.LogAxes.Width - LegendWidth - d, Me.LogAxes.Width - d)
+            Dim TopLeft As New Geometry.Box(Me.LogAxes.Height - d, Me.LogAxes.Height - LegendHeight - d, d, d + LegendWidth)
             b = TopLeft.ToPolyline.IntersectsOutline(CurvesOnChart)
 
             ' Αν δεν έχει τομή πάνω-αριστερά βάλ'το εκεί
@@ -520,7 +520,7 @@ Namespace Global.VelmeMex.Drawings.Charts
                     Dim CharCurve As CharacteristicCurve = CType(e, CharacteristicCurve)
                     If e.BoundingBox.IsPointInside(TransPoint, 0) Then
                         Dim p As Geometry.Point = TransPoint.GetProjection(CharCurve.PolylineOnChart)
-                        If p Is Nothing Then Return Nothing
+                        If p Is Nothing Then Continue For
                         If p.Distance2D(TransPoint) < Offset Then
                             TransPoint.X = p.X
                             TransPoint.Y = p.Y
