@@ -166,6 +166,7 @@ Public Class Angle
   Public Shared Function DToR(nDegrees As Double, Optional truncate As Boolean = False) As Double
     ' e.g. 180 gives PI.
     Dim retRadians As Double = nDegrees * PI / 180.0
+    If truncate Then retRadians = NormalizeAngle(retRadians)
     Return retRadians
   End Function
 
