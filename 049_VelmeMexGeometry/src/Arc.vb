@@ -94,14 +94,15 @@ Public Class Arc
 		End Set
 	End Property
 	''' <summary>
-	''' Uses tan(sweep/4). The sweep is the raw difference of the normalized angles, so it is
-	''' negative when the end normalizes below the start. A quarter arc gives about 0.414.
+	''' Uses tan(sweep/4). The sweep is the difference of the normalized angles, with a full turn
+	''' added when the end normalizes below the start. A quarter arc gives about 0.414.
 	''' </summary>
 	Public ReadOnly Property Bulge As Double
 		Get
 			Dim a0 = Angle.NormalizeAngle(Me.StartAngle)
 			Dim a1 = Angle.NormalizeAngle(Me.EndAngle)
 			Dim was = a1 - a0
+			If was < 0 Then was += Math.PI * 2
 			Return Math.Tan(was / 4)
 		End Get
 	End Property
@@ -111,28 +112,16 @@ Public Class Arc
 		Dim r = Math.Round(pt.Distance2D(Me.Center), 4)
 		If r <> Math.Round(Me.Radius, 4) Then Return False
 		Dim ptAngle As Double = 0
-		If Me.StartAngle - Me.EndAngle < 0 Then
-			ptAngle = Me.Center.GetAngle(pt)
-		Else
-			ptAngle = pt.GetAngle(Me.Center)
-		End If
-		Dim b1 = Math.Min(Me.StartAngle, Me.EndAngle)
-		Dim b2 = Math.Max(Me.StartAngle, Me.EndAngle)
-		If ptAngle < b1 Or ptAngle > b2 Then Return False
+		ptAngle = Angle.NormalizeAngle(Me.Center.GetAngle(pt) - Me.StartAngle)
+		If ptAngle > Me.NormalizedAngle Then Return False
 		Return True
 	End Function
 	Function IsPointInArc(pt As Point) As Boolean
 		Dim r = Math.Round(pt.Distance2D(Me.Center), 4)
 		If r > Math.Round(Me.Radius, 4) Then Return False
 		Dim ptAngle As Double = 0
-		If Me.StartAngle - Me.EndAngle < 0 Then
-			ptAngle = Me.Center.GetAngle(pt)
-		Else
-			ptAngle = pt.GetAngle(Me.Center)
-		End If
-		Dim b1 = Math.Min(Me.StartAngle, Me.EndAngle)
-		Dim b2 = Math.Max(Me.StartAngle, Me.EndAngle)
-		If ptAngle < b1 Or ptAngle > b2 Then Return False
+		ptAngle = Angle.NormalizeAngle(Me.Center.GetAngle(pt) - Me.StartAngle)
+		If ptAngle > Me.NormalizedAngle Then Return False
 		Return True
 
 	End Function
