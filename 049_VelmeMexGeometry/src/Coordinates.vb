@@ -173,7 +173,7 @@ Public Class Coordinates
 
         ' The nearest angle wins. On equal distances, the earlier orientation in N..NNW order is
         ' kept, because OrderBy is stable.
-        Return GetNormalizedOrientationAngles(northAngleDegrees).OrderBy(Function(kvp As KeyValuePair(Of Orientations, Double)) System.Math.Abs(drawingAngleDegrees - kvp.Value)).First().Key
+        Return GetNormalizedOrientationAngles(northAngleDegrees).OrderBy(Function(kvp As KeyValuePair(Of Orientations, Double)) System.Math.Min(System.Math.Abs(drawingAngleDegrees - kvp.Value), 360 - System.Math.Abs(drawingAngleDegrees - kvp.Value))).First().Key
 
     End Function
 
@@ -860,7 +860,7 @@ Public Class Coordinates
         MyFile.WriteLine("<html>")
         MyFile.WriteLine("<head>")
         MyFile.WriteLine("<title>" + PlaceName + "</title>")
-        MyFile.WriteLine("<meta http-equiv=""Content-Type"" content=""text/html; charset=iso-8859-7"">")
+        MyFile.WriteLine("<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8"">")
         MyFile.WriteLine("</head>")
         MyFile.WriteLine("<body>")
         MyFile.WriteLine("<iframe width=""" & Width & """ height=""" & Height & """ frameborder=""0"" scrolling=""no"" marginheight=""0"" marginwidth=""0"" ")
