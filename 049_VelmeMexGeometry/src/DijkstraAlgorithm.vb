@@ -19,6 +19,10 @@ Public Class DijkstraAlgorithm
     Public Sub Execute(ByVal Source As Graph.Vertex,
                        ByVal nTarget As Graph.Vertex)
 
+        settlednodes.Clear() : unsettlednodes.Clear()
+        For Each n As Graph.Vertex In New List(Of Graph.Vertex)(distance.Keys)
+            distance(n) = Infinity : predecessors(n) = Nothing
+        Next
         distance(Source) = 0
         ' A node is queued again each time its distance improves, so it can be settled more than
         ' once and relax its neighbours with the newer distance.
