@@ -78,7 +78,7 @@ Public Class Edge
 
     Public ReadOnly Property InvertedFaceSlope As Double
         Get
-            Return 90 - _FaceSlope.Value
+            Return Math.PI / 2 - _FaceSlope.Value
         End Get
     End Property
 
