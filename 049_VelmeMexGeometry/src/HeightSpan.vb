@@ -106,9 +106,9 @@ Public Class HeightSpan
             Return x = y
         End Function
         Public Function GetHashCode1(obj As HeightSpan) As Integer Implements IEqualityComparer(Of HeightSpan).GetHashCode
-            ' 1.2345..2.0 gives 1234 + 2000 = 3234. Ends beyond about ±2,147,483 overflow the
-            ' Integer conversion or the sum and throw OverflowException.
-            Dim l As Integer = CInt(Int(obj.Bottom * 1000)) + CInt(Int(obj.Top * 1000))
+            ' Ends that agree within 0.001 may lie on either side of any rounding step, so every
+            ' span shares one hash and Equals1 decides.
+            Dim l As Integer = 0
             Return l
         End Function
     End Class
