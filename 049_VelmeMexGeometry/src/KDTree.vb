@@ -341,6 +341,11 @@ Public Class KDTree(Of T As Point)
             Dim nodes As IList(Of T) = GetAllPoints()
             ' Rebuilt starting at this node's axis so it keeps the axis order its parent expects.
             Dim newNode As Node = Tree.CreateNodes(nodes, Axis)
+            If Parent Is Nothing Then
+                Tree.Root = newNode
+                Return
+            End If
+
             If Parent.Left Is Me Then
                 Parent.Left = newNode
             End If
@@ -426,7 +431,7 @@ Public Class KDTree(Of T As Point)
             End If
 
             Dim tmpD As Double = Math.Abs(getAxisValue(Axis, point) - AxisValue())
-            If radius * radius >= tmpD Then
+            If Axis = 2 OrElse radius >= tmpD Then
                 current = If(cmp >= 0, Right, Left)
                 If current IsNot Nothing Then
                     Dim nodes As IList(Of Node) = current.RangeSearch(point, radius)
