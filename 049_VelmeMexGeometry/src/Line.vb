@@ -611,7 +611,7 @@ Public Class Line
     End Function
 
     Public Function GetParallelEndingAt(point As Point) As Line
-        Return New Line(point.Polar(-Angle, Length2D), point)
+        Return New Line(point.Polar(Angle + PI, Length2D), point)
     End Function
 
     Public Function ParallelTo(otherLine As Line, Optional angleDifferenceThreshold As Double = 0.001) As Boolean
@@ -619,7 +619,7 @@ Public Class Line
         Dim angle1 As Double = Me.Angle Mod PI
         Dim angle2 As Double = otherLine.Angle Mod PI
         Dim angle3 As Double = Abs(angle1 - angle2)
-        Return angle3 < angleDifferenceThreshold
+        Return angle3 < angleDifferenceThreshold OrElse Abs(angle3 - PI) < angleDifferenceThreshold
     End Function
 
     Public Function IsParallel3D(other As Line) As Boolean
@@ -745,7 +745,7 @@ Public Class Line
 
     Public Function Distance2d(other As Line) As Double
         Dim shortestLine As Line = If(Length < other.Length, Me, other)
-        Dim LongerLine As Line = If(Length > other.Length, Me, other)
+        Dim LongerLine As Line = If(shortestLine Is Me, other, Me)
         Return shortestLine.MidPoint.DistanceFromLine(LongerLine)
     End Function
 
@@ -994,8 +994,12 @@ Public Class Line
         ' Select Case True runs the first Case whose expression is True, so the order of the cases
         ' below matters.
         Select Case True
-            ' When neither cutter end lies on this line, the whole line is kept as a copy.
-            Case Not fromPointCondition AndAlso Not toPointCondition : result.Add(New Line(Me))
+            ' When neither cutter end lies on this line, the whole line is kept as a copy unless
+            ' the cutter covers it.
+            Case Not fromPointCondition AndAlso Not toPointCondition
+                If Not (FromPoint.IsOnLine(New Line(pFrom, pTo)) AndAlso ToPoint.IsOnLine(New Line(pFrom, pTo))) Then
+                    result.Add(New Line(Me))
+                End If
             Case fromPointCondition AndAlso toPointCondition
                 result.Add(New Line(_FromPoint, pFrom))
                 result.Add(New Line(pTo, _ToPoint))
@@ -1042,7 +1046,7 @@ Public Class Line
         Dim p4 As Point = other.ToPoint
 
         Dim Area1 As Double = Area(p1, p3, p2) ' = 0 unless p1 & p3 & p2 are collinear. 
-        Dim Area2 As Double = Area(p3, p2, p4) ' = 0 unless p3 & p2 & p4 are collinear
+        Dim Area2 As Double = Area(p1, p2, p4) ' = 0 unless p1 & p2 & p4 are collinear
 
         ' Both areas near zero only means all four points are collinear in plan. The segments need
         ' not share any stretch: (0,0)-(1,0) and (5,0)-(6,0) return True.
@@ -1331,7 +1335,7 @@ Public Class Line
         ' negative partCount makes Enumerable.Range throw.
         Dim partLength As Double = Length / partCount
 
-        Return Enumerable.Range(1, partCount).Select(Function(i) New Line(GetPointOnLine((i - 1) * partLength), GetPointOnLine(i * partLength))).ToList
+        Return Enumerable.Range(1, partCount).Select(Function(i) New Line(FromPoint.GetDisplaced3D(Me, (i - 1) * partLength), FromPoint.GetDisplaced3D(Me, i * partLength))).ToList
 
     End Function
 
@@ -1821,7 +1825,7 @@ Public Class Line
         Return polyline.LineSegments.Any(Function(s) s.Intersects(Me, Line.IntersectionType.NoExtend))
     End Function
     Public Function GetIntersectionPoints(polyline As Polyline) As IEnumerable(Of Point)
-        Return GetIntersections(polyline.LineSegments, Line.IntersectionType.NoExtend)
+        Return polyline.LineSegments.Select(Function(s) GetIntersection(s, True, Line.IntersectionType.NoExtend)).Where(Function(ip) ip IsNot Nothing).ToList
     End Function
 
     Public Function GetInverted() As Line
