@@ -28,8 +28,8 @@ Public Module LineExtensions
     <Runtime.CompilerServices.Extension>
     Public Function GetOrderedByDistance(lines As IEnumerable(Of Line), refPoint As Point, Optional proximityThreshold As Double = 1.0, Optional extendLinesToInfinity As Boolean = False) As IEnumerable(Of Line)
         ' Cheap bounding-box prefilter that skips the projection for lines clearly out of
-        ' range.
-        Return lines.Where(Function(l) l.BoundingBox.IsPointInside(refPoint, proximityThreshold * 2)). _
+        ' range (finite lines only).
+        Return lines.Where(Function(l) extendLinesToInfinity OrElse l.BoundingBox.IsPointInside(refPoint, proximityThreshold * 2)). _
             Select(Function(l) New With {.Line = l, .Projection = refPoint.GetProjection(l, extendLinesToInfinity)}). _
             Where(Function(t) Not t.Projection Is Nothing). _
             Select(Function(t) New With {.Line = t.Line, .Projection = t.Projection, .Distance = refPoint.Distance2D(.Projection)}). _
