@@ -26,8 +26,9 @@ Public Class MatrixUtil
 
         Dim dotProduct As Double = modelVector.Dot(pipeAccessoryVector)
         ' For opposite unit vectors the dot product is -1 and the rotation axis between them is
-        ' undefined. Only that exact value takes the half-turn branch below.
-        If dotProduct <> -1 Then
+        ' undefined. Directions whose unit dot product is within nine decimals of it take the
+        ' half-turn branch below.
+        If Math.Round(dotProduct / (modelVector.Length * pipeAccessoryVector.Length), 9) <> -1 Then
             Dim q As New Quaternion(modelVector, pipeAccessoryVector)
             Dim m2 As New Matrix(q)
             m.Multiply(m2)
