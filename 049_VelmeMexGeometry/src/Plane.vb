@@ -90,6 +90,7 @@ Public Class Plane
     Public Function GetAngle(other As Plane) As Double
         ' Math.Acos returns radians.
         Dim d As Double = Normal.Dot(other.Normal)
+        d = Math.Max(-1.0, Math.Min(1.0, d))
         Return Math.Acos(d)
     End Function
 
@@ -133,7 +134,7 @@ Public Class Plane
         Dim x As VectorDraw.Geometry.gPoint = Nothing
         Dim y As VectorDraw.Geometry.gPoint = Nothing
         If ret1 = PlaneLineIntersectionResult.IntersectionInUniquePoint Then
-            If ret2 = PlaneLineIntersectionResult.IntersectionInUniquePoint Then
+            If ret2 = PlaneLineIntersectionResult.IntersectionInUniquePoint AndAlso Not other.IsOnMe(PointA) Then
                 x = pa
                 y = pb
             ElseIf ret3 = PlaneLineIntersectionResult.IntersectionInUniquePoint Then
@@ -146,6 +147,7 @@ Public Class Plane
                 y = pc
             End If
         End If
+        If x Is Nothing OrElse y Is Nothing Then Return Nothing
         Return New Line(New Point(x, 1, -1), New Point(y, 1, -1), "")
     End Function
 
