@@ -1026,10 +1026,11 @@ Public Class Point
     End Function
 
     Public Shared Function FromDebugStringN3(s As String) As Point
-        Dim ss As String() = s.Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)
+        Dim sep As String = If(s.Contains(", "), ", ", ",")
+        Dim ss As String() = s.Trim().Trim("("c, ")"c).Split(New String() {sep}, StringSplitOptions.RemoveEmptyEntries)
 
         Dim l As List(Of Double) = (From p In ss
-                                    Select Double.Parse(p, System.Globalization.CultureInfo.InvariantCulture)).ToList()
+                                    Select Double.Parse(p, NumberStyles.Number, System.Globalization.CultureInfo.InvariantCulture)).ToList()
 
         Return New Point(l(0), l(1), l(2))
     End Function
@@ -1071,7 +1072,7 @@ Public Class Point
         Dim newZ As Double = Globals.InterpolatePointInTriangle(New gPoint(X, Y), PlanePoint1.TogPoint(), PlanePoint2.TogPoint(), PlanePoint3.TogPoint())
         ' Only the backing Z value is written, so no unit conversion is applied to X and Y.
         ' Only this point's X and Y feed the interpolation.
-        _Z.Value = newZ
+        _Z.Value = ViewToStorage(newZ)
     End Sub
 
     Public Function GetProjectionOnPlane(planePoint1 As Point, planePoint2 As Point, planePoint3 As Point) As Point
@@ -1267,6 +1268,13 @@ Public Class Point
         Return New gPoint(Me.X, Me.Y, Me.Z)
     End Function
 
+    Private Function ViewToStorage(value As Double) As Double
+        If Me.Unit = Me.ViewUnit Then
+            Return value
+        End If
+        Return Units.UnitConverter.Convert(value, Me.ViewUnit, Me.Unit)
+    End Function
+
     ''' <summary>
     ''' Changes the coordinates of this point displacing it according to the specified Vector.
     ''' </summary>
@@ -1276,9 +1284,9 @@ Public Class Point
 
         ' The backing fields are written directly, so Unit and ViewUnit are left as they are.
         ' The values come from Polar, which works in this point's view unit.
-        _X.Value = v.X
-        _Y.Value = v.Y
-        _Z.Value = v.Z
+        _X.Value = ViewToStorage(v.X)
+        _Y.Value = ViewToStorage(v.Y)
+        _Z.Value = ViewToStorage(v.Z)
     End Sub
 
     Public Sub Displace(fromPoint As Point, toPoint As Point)
@@ -1289,9 +1297,9 @@ Public Class Point
         Dim v As New Point
         v.SetOffsetFrom(Me, displacementVector, displacementVector.Length)
 
-        _X.Value = v.X
-        _Y.Value = v.Y
-        _Z.Value = v.Z
+        _X.Value = ViewToStorage(v.X)
+        _Y.Value = ViewToStorage(v.Y)
+        _Z.Value = ViewToStorage(v.Z)
     End Sub
     ''' <summary>
     ''' Returns a new point displacing a copy of this point according to the specified Vector.
@@ -2011,9 +2019,9 @@ Public Class Point
     ''' <param name="axis">The symmetry axis.</param>
     ''' <returns></returns>
     Public Function MirrorOn(axis As Line) As Point
-        ' Reflection takes the foot on the bounded axis and steps the same XY distance past it
-        ' on the far side. Z is kept from this point.
-        Dim projection As Point = Me.GetProjection(axis, False)
+        ' Reflection takes the foot on the axis extended to infinity and steps the same XY
+        ' distance past it on the far side. Z is kept from this point.
+        Dim projection As Point = Me.GetProjection(axis, True)
         Dim angle As Double = projection.GetAngle(Me)
         Dim distance As Double = projection.Distance2D(Me)
         Dim p As New Point(projection.Polar(angle + System.Math.PI, distance))
