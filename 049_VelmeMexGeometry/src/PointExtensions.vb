@@ -22,7 +22,7 @@ Public Module PointExtensions
     ''' <returns></returns>
     <Runtime.CompilerServices.Extension>
     Public Function MirrorOnYAxis(points As IEnumerable(Of Point)) As IEnumerable(Of Point)
-        Return points.Select(Function(p) p.WithY(-p.X)).ToList()
+        Return points.Select(Function(p) p.WithX(-p.X)).ToList()
     End Function
 
 #End Region 'Displace
