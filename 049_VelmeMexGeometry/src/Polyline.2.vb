@@ -183,8 +183,11 @@ Partial Public Class Polyline
         Vertexes.Remove(EndVertex)
         Dim ordered As New List(Of Point)
         Dim available As New List(Of Point)
+        Dim remaining As New List(Of Vertex)
+        Dim orderedVertexes As New List(Of Vertex)
         For Each v As Vertex In Vertexes
             available.Add(New Point(v.X, v.Y))
+            remaining.Add(v)
         Next
         Dim p As New Point(StartVertex.X, StartVertex.Y)
         While available.Count > 0
@@ -193,8 +196,17 @@ Partial Public Class Polyline
             Dim np As Point = p.GetClosest(available.ToArray)
             ordered.Add(np)
             p = np
+            Dim k As Integer = available.IndexOf(np)
+            orderedVertexes.Add(remaining(k))
+            remaining.RemoveAt(k)
             available.Remove(np)
         End While
+        Vertexes.Clear()
+        Vertexes.Add(StartVertex)
+        For Each v As Vertex In orderedVertexes
+            Vertexes.Add(v)
+        Next
+        Vertexes.Add(EndVertex)
     End Sub
 
 
@@ -332,7 +344,7 @@ Partial Public Class Polyline
         Dim firstP = _Vertexes(0)
         ' The closing edge is checked last: if the final vertex coincides with the first, the
         ' first one is dropped.
-        If lastP.Distance3D(firstP) < distanceEqualityThreshold Then
+        If _Vertexes.Count > 1 AndAlso lastP.Distance3D(firstP) < distanceEqualityThreshold Then
             ' remove first or last
             _Vertexes.RemoveAt(0)
         End If
@@ -340,18 +352,9 @@ Partial Public Class Polyline
     End Sub
 
     Public Function GetReversed() As Geometry.Polyline
-        Dim vl As New List(Of Geometry.Vertex)
-        If IsClosed Then
-            vl.Add(_Vertexes(0))
-            For I As Integer = _Vertexes.Count - 1 To 1 Step -1
-                vl.Add(_Vertexes(I))
-            Next
-        Else
-            For I As Integer = _Vertexes.Count - 1 To 0 Step -1
-                vl.Add(_Vertexes(I))
-            Next
-        End If
-        Return New Geometry.Polyline(vl, Me.IsClosed)
+        Dim r As New Geometry.Polyline(Me)
+        r.Reverse()
+        Return r
     End Function
 
 
@@ -377,11 +380,14 @@ Partial Public Class Polyline
                 VertexList.Add(_Vertexes(I))
             Next
         End If
+        Dim oldBulges = _Vertexes.Select(Function(v) v.Bulge).ToList()
         For I As Integer = 0 To VertexList.Count - 1
-            If I = VertexList.Count - 1 Then ' last vertex gets nulled bulge
+            If IsClosed Then
+                VertexList(I).Bulge = -(oldBulges(VertexList.Count - 1 - I))
+            ElseIf I = VertexList.Count - 1 Then ' last vertex gets nulled bulge
                 VertexList(I).Bulge = 0
             Else
-                VertexList(I).Bulge = -(_Vertexes(_Vertexes.Count - 2 - I).Bulge)
+                VertexList(I).Bulge = -(oldBulges(_Vertexes.Count - 2 - I))
             End If
         Next
         _Vertexes = VertexList
