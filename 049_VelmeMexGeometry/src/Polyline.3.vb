@@ -61,6 +61,7 @@ Partial Public Class Polyline
         Dim v2 As vdPolyline = other.ToVdPolyline(Nothing, Nothing, Nothing, ClosedFlagArgument.LeaveAsIs, Nothing, True, "", Nothing)
         Dim c As vdCurves = v1.Combine(v2, 0)
         Dim l As New List(Of Polyline)
+        If c Is Nothing Then Return l
         For Each curve As vdCurve In c
             If TypeOf curve Is vdPolyline Then
                 Dim np As New Polyline(DirectCast(curve, vdPolyline))
@@ -231,10 +232,9 @@ Partial Public Class Polyline
             Result = Subtract(Result, sp)
         Next
         Dim DuplicatedPolyline As Polyline = Polyline.GetDuplicate(Result)
-        Dim c As Integer = 1
-        Do While DuplicatedPolyline IsNot Nothing AndAlso c < subs.Count
+        Do While DuplicatedPolyline IsNot Nothing
             Result.Remove(DuplicatedPolyline)
-            c += 1
+            DuplicatedPolyline = Polyline.GetDuplicate(Result)
         Loop
         Return Result
     End Function
@@ -291,7 +291,7 @@ Partial Public Class Polyline
         Dim SubtractionChangedMe As Boolean
         Do While t IsNot Nothing
             Dim s = Subtract(t, sp, SubtractionChangedMe)
-            If SubtractionChangedMe Then
+            If SubtractionChangedMe AndAlso s IsNot Nothing Then
                 For Each sh In s
                     sh.Label = "t"
                 Next
