@@ -144,7 +144,7 @@ Partial Public Class Polyline : Implements ISerializable
     Public Function To3DFaces(d As VectorDraw.Professional.vdObjects.vdDocument, Color As Drawing.Color) As List(Of VectorDraw.Professional.vdFigures.vd3DFace)
         Dim lList As New List(Of VectorDraw.Professional.vdFigures.vd3DFace)
 
-        If Vertexes.Count <= 0 Then Return lList
+        If Vertexes.Count < 3 Then Return lList
 
         Dim lPnts As New VectorDraw.Geometry.gPoints
         For Each lV As Vertex In Vertexes
@@ -365,6 +365,7 @@ Partial Public Class Polyline : Implements ISerializable
             End If
             lIndex += 1
         Next
+        lResult.IsClosed = IsClosed
         Return lResult
     End Function
 
