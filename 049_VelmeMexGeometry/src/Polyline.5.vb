@@ -151,7 +151,7 @@ Partial Public Class Polyline
             Dim ilx As gPoint = p0.Polar(ang, x)
 
             Dim irz As gPoint = irx.Polar(ang + Math.PI / 2, zeta)
-            Dim ilz As gPoint = ilx.Polar(ang - Math.PI / 2, zeta)
+            Dim ilz As gPoint = ilx.Polar(ang + Math.PI / 2, zeta)
             ' The fixed insert index needs at least three vertexes in the list.
             Vertexes.Insert(3, New Vertex(irx.x, irx.y, 0, 0, 801))
             Vertexes.Insert(4, New Vertex(irz.x, irz.y, 0, 0, 801))
@@ -465,8 +465,8 @@ Partial Public Class Polyline
         Dim newd As Double = (distMid * ToPercent) / 100
         Dim pmn As Point = p2.Polar(p2.GetAngle(p3), newd)
         Dim pcn As Point = p1.Polar(p1.GetAngle(p4), newd)
-        p3 = pmn
-        p4 = pcn
+        Vertexes(2).X = pmn.X : Vertexes(2).Y = pmn.Y : Vertexes(2).Z = pmn.Z
+        Vertexes(3).X = pcn.X : Vertexes(3).Y = pcn.Y : Vertexes(3).Z = pcn.Z
     End Sub
     ''' <summary>
     ''' The vertex at index goes into both halves. For example, index 2 of five vertexes gives
