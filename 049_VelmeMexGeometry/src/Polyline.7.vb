@@ -72,7 +72,7 @@ Partial Public Class Polyline : Implements VelmeMex.DataTypes.ISerializable
         End Property
 
         Public Function GetInverted() As PolySegment
-            Return New PolySegment(New Vertex(Me.EndVertex), New Vertex(Me.StartVertex))
+            Return New PolySegment(New Vertex(Me.EndVertex, -Me.StartVertex.Bulge), New Vertex(Me.StartVertex, 0#))
         End Function
 
         Public Function MidPoint() As Point
@@ -266,7 +266,6 @@ Partial Public Class Polyline : Implements VelmeMex.DataTypes.ISerializable
         For Each cp In cornerPoints
             allPoints.Remove(cp)
         Next
-        allPoints.AddRange(polylines.SelectMany(Function(p) p.Points))
 
         Call Point.RemoveDuplicates(allPoints)
 
@@ -354,7 +353,7 @@ Partial Public Class Polyline : Implements VelmeMex.DataTypes.ISerializable
         result.FixedPolylines.ToList.ForEach(Sub(p) p.RemoveExtendingSegments())
         result.Groups = Polyline.GroupTouching(result.FixedPolylines).ToArray
         result.GroupPoints = result.Groups.Select(Function(pl) Polyline.GetOutlinePoints(pl, outlinePointsDistance).ToArray).ToArray
-        result.CombinedPolylines = result.Groups.Select(Function(pl) Polyline.GetConcaveHull(pl, scaleFactor, concavity)).ToArray
+        result.CombinedPolylines = result.Groups.Select(Function(pl) Polyline.GetConcaveHull(pl, scaleFactor, concavity, outlinePointsDistance)).ToArray
 
         Return result
     End Function
@@ -441,7 +440,7 @@ Partial Public Class Polyline : Implements VelmeMex.DataTypes.ISerializable
 
         'We'll combine polylines together, each polyline can be combined with more than one
 
-        Dim combinations = polylines.Select(Function(p) Polyline.GetCombination(polylines, p)).OrderBy(Function(c) c.Count).OrderBy(Function(c) c.Sum(Function(p) p.Area))
+        Dim combinations = polylines.Select(Function(p) Polyline.GetCombination(polylines, p)).OrderBy(Function(c) c.Count).ThenBy(Function(c) c.Sum(Function(p) p.Area))
         Dim bestCombination = combinations.ToList.First
         ' Only the chosen combination is cleaned: repeated points are removed, then points lying
         ' on a straight run within 0.001.
@@ -504,7 +503,7 @@ Partial Public Class Polyline : Implements VelmeMex.DataTypes.ISerializable
 
         For Each otherP In other
             'If one of the two polylines is inside the other - Don't combine
-            If p.IsInside(otherP) Or otherP.IsInside(p) Then Return Nothing
+            If p.IsInside(otherP) Or otherP.IsInside(p) Then Continue For
 
             'We create a combination and if it is not in a substansial way larger than just the sum of the areas
             'of the two polylines it (the combination) is accepted
