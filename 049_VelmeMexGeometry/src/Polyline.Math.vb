@@ -224,7 +224,7 @@ Partial Public Class Polyline
 
       ElseIf Math.Abs(StartVertex.Bulge).Round(4) = 1.0 Then
         Dim L = New Line(StartVertex, EndVertex)
-        If StartVertex.Bulge < 1.0 Then
+        If StartVertex.Bulge < 0.0 Then
           L = L.Rotate(0.5 * Math.PI, StartVertex)
         Else
           L = L.Rotate(-0.5 * Math.PI, StartVertex)
@@ -267,7 +267,7 @@ Partial Public Class Polyline
 
       ElseIf Math.Abs(StartVertex.Bulge).Round(4) = 1.0 Then
         Dim L = New Line(StartVertex, EndVertex)
-        If StartVertex.Bulge < 1.0 Then
+        If StartVertex.Bulge < 0.0 Then
           L = L.Rotate(-0.5 * Math.PI, StartVertex)
         Else
           L = L.Rotate(0.5 * Math.PI, StartVertex)
