@@ -400,7 +400,7 @@ Partial Public Class Polyline
                 ElseIf i = Vertexes.Count - 1 Then
                     Dim Vm1 As Point = Vertexes(Vertexes.Count - 2)
                     Dim pA As Point = A.Polar(A.GetAngle(Vm1) + (System.Math.PI / 2), offset)
-                    ret.Vertexes.Add(New Geometry.Vertex(pA.X, pA.Y, Vm1.Z, 0, 801))
+                    ret.Vertexes.Add(New Geometry.Vertex(pA.X, pA.Y, pA.Z, 0, 801))
                 Else
                     Dim Vp1 As Point = Vertexes(i + 1)
                     Dim Vm1 As Point = Vertexes(i - 1)
