@@ -91,7 +91,7 @@ Partial Public Class Rectangle
         ' The diagonal of length c is split into components along the rotated axes. sin(phi2) is 1
         ' and sin(phi3) equals cos(phi1), so width is c·cos(phi1) and height is c·sin(phi1).
         Dim c As Double = LowerLeftPoint.Distance2D(UpperRightPoint)
-        Dim phi1 As Double = alfa + LowerLeftPoint.GetAngle(UpperRightPoint)
+        Dim phi1 As Double = LowerLeftPoint.GetAngle(UpperRightPoint) - alfa
         Dim phi2 As Double = System.Math.PI / 2
         Dim phi3 As Double = System.Math.PI - (phi1 + phi2)
 
@@ -208,7 +208,7 @@ Partial Public Class Rectangle
 
         Const Epsilon As Double = 0.001
 
-        Dim intersections = Me.ToPolyline.LineSegments.Select(Function(l) New With {.Line = line, .Intersection = l.GetIntersection(line, True, Line.IntersectionType.ExtendBoth)}).Where(Function(x) x.Intersection IsNot Nothing).ToList
+        Dim intersections = Me.ToPolyline.LineSegments.Select(Function(l) New With {.Line = l, .Intersection = l.GetIntersection(line, True, Line.IntersectionType.ExtendBoth)}).Where(Function(x) x.Intersection IsNot Nothing).ToList
         If intersections.Count = 0 Then Return Nothing
         ' Only a line that meets exactly two sides goes on; any other count returns Nothing.
         If intersections.Count <> 2 Then Return Nothing
