@@ -32,8 +32,8 @@ Public Class Point2dComparer
     End Function
 
     Public Overloads Function GetHashCode(obj As Point) As Integer Implements IEqualityComparer(Of Point).GetHashCode
-        ' The hash also ignores Z. Example: (2.3, 4.6) gives 2 + 5 = 7. CInt throws
-        ' OverflowException outside the Int32 range.
-        Return CInt(obj.X) + CInt(obj.Y)
+        ' The hash is the same for every point, because points within the threshold
+        ' can lie on either side of any rounding boundary.
+        Return 0
     End Function
 End Class
