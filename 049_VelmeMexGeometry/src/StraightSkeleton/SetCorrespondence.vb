@@ -22,30 +22,30 @@ Namespace StraightSkeleton
 		''' member is re-pointed; the B side is merged the same way.
 		''' </summary>
 		Public Sub put(ByVal a As A, ByVal b As B)
-			Dim lsa As LinkedHashSet(Of A) = CType(getSet(a, whichA), LinkedHashSet(Of A))
-			Dim lsb As LinkedHashSet(Of B) = CType(getSet(b, whichB), LinkedHashSet(Of B))
+			Dim lsa As LinkedHashSet(Of A) = getSetOf(a, whichA)
+			Dim lsb As LinkedHashSet(Of B) = getSetOf(b, whichB)
 			Dim cola As ICollection = setToSet.getA(lsb)
 			Dim colb As ICollection = setToSet.getB(lsa)
 			If (Not cola Is Nothing AndAlso cola IsNot lsa) Then
 				Dim tlsa As LinkedHashSet(Of A) = DirectCast(cola, LinkedHashSet(Of A))
 				tlsa.AddRange(lsa)
 				For Each x In lsa
-					whichA.Add(x, tlsa)
+					whichA(x) = tlsa
 				Next
 				lsa = tlsa
 			Else
-				whichA.Add(a, lsa)
+				whichA(a) = lsa
 			End If
 
 			If (Not colb Is Nothing AndAlso colb IsNot lsb) Then
 				Dim tlsb As LinkedHashSet(Of B) = DirectCast(colb, LinkedHashSet(Of B))
 				tlsb.AddRange(lsb)
 				For Each x In lsb
-					whichB.Add(x, tlsb)
+					whichB(x) = tlsb
 				Next
 				lsb = tlsb
 			Else
-				whichB.Add(b, lsb)
+				whichB(b) = lsb
 			End If
 
 			' Links the merged groups last, once both sides point at their final sets.
@@ -58,7 +58,7 @@ Namespace StraightSkeleton
 		''' changes nothing.
 		''' </summary>
 		Public Function getSetA(ByVal a As A) As LinkedHashSet(Of B)
-			Dim lsa As LinkedHashSet(Of A) = CType(getSet(a, whichA), LinkedHashSet(Of A))
+			Dim lsa As LinkedHashSet(Of A) = getSetOf(a, whichA)
 			Dim lsb As LinkedHashSet(Of B) = setToSet.getB(lsa)
 			If (lsb Is Nothing) Then
 				Return New LinkedHashSet(Of B)()
@@ -67,7 +67,7 @@ Namespace StraightSkeleton
 		End Function
 
 		Public Function getSetB(ByVal b As B) As LinkedHashSet(Of A)
-			Dim lsb As LinkedHashSet(Of B) = CType(getSet(b, whichB), LinkedHashSet(Of B))
+			Dim lsb As LinkedHashSet(Of B) = getSetOf(b, whichB)
 			Dim lsa As LinkedHashSet(Of A) = setToSet.getA(lsb)
 			If (lsa Is Nothing) Then
 				Return New LinkedHashSet(Of A)()
@@ -89,12 +89,22 @@ Namespace StraightSkeleton
 			Return ls
 		End Function
 
+		Private Function getSetOf(Of T)(ByVal o As T, ByVal sset As IDictionary) As LinkedHashSet(Of T)
+			Dim ls As LinkedHashSet(Of T) = CType(sset(o), LinkedHashSet(Of T))
+			If (ls Is Nothing) Then
+				ls = New LinkedHashSet(Of T)()
+				ls.Add(o)
+				sset.Add(o, ls)
+			End If
+			Return ls
+		End Function
+
 		''' <summary>
 		''' Only the A side shrinks; the link to the B group is dropped once the A group is empty.
 		''' </summary>
 		Public Sub removeA(ByVal a As A)
 
-			Dim lsa As LinkedHashSet(Of A) = CType(getSet(a, whichA), LinkedHashSet(Of A))
+			Dim lsa As LinkedHashSet(Of A) = getSetOf(a, whichA)
 			lsa.Remove(a)
 			whichA.Remove(a)
 			If (lsa.Count = 0) Then
@@ -125,8 +135,8 @@ Namespace StraightSkeleton
 			''' </summary>
 			Public Function convert() As SetCorrespondence(Of A, C)
 				Dim res As SetCorrespondence(Of A, C) = New SetCorrespondence(Of A, C)()
-				res.whichA = New LinkedDictionary(Of A, LinkedHashSet(Of A))(Me.current.whichA)
-				res.whichB = New LinkedDictionary(Of C, LinkedHashSet(Of C))(Me.lookup.whichB)
+				res.whichA = copySets(Me.current.whichA)
+				res.whichB = copySets(Me.lookup.whichB)
 				For Each ha As LinkedHashSet(Of A) In Me.current.setToSet.ab.Keys
 					For Each itemA As A In ha
 						For Each itemB As B In Me.current.getSetA(itemA)
@@ -136,6 +146,22 @@ Namespace StraightSkeleton
 						Next itemB
 					Next itemA
 				Next ha
+				Return res
+			End Function
+
+			Private Shared Function copySets(Of T)(ByVal src As LinkedDictionary(Of T, LinkedHashSet(Of T))) As LinkedDictionary(Of T, LinkedHashSet(Of T))
+				Dim res As New LinkedDictionary(Of T, LinkedHashSet(Of T))(src)
+				Dim done As New HashSet(Of T)()
+				For Each k As T In src.Keys
+					If done.Add(k) Then
+						Dim s As New LinkedHashSet(Of T)()
+						s.AddRange(src(k))
+						For Each m As T In s
+							res(m) = s
+							done.Add(m)
+						Next
+					End If
+				Next
 				Return res
 			End Function
 
