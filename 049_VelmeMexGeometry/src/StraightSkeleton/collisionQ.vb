@@ -232,9 +232,9 @@ Public Class CollisionQ
 
         ' can't collide with things uphill or already seen
         If edge.uphill.angle(corner.prevL.uphill) < 0.0001 AndAlso
-            edge.direction.angle(corner.prevL.uphill) < 0.0001 OrElse
+            edge.direction.angle(corner.prevL.direction) < 0.0001 OrElse
             edge.uphill.angle(corner.nextL.uphill) < 0.0001 AndAlso
-            edge.direction.angle(corner.nextL.uphill) < 0.0001 Then
+            edge.direction.angle(corner.nextL.direction) < 0.0001 Then
             Return
         End If
 
@@ -328,7 +328,7 @@ Public Class CollisionQ
             If toAdd.prevL IsNot toAdd.nextL Then
                 skel.liveEdges.Remove(toAdd.nextL)
                 For Each c As Corner In toAdd.nextL.currentCorners
-                    toAdd.nextL.currentCorners.Add(c)
+                    toAdd.prevL.currentCorners.Add(c)
                 Next
                 skel.output.merge(toAdd.prevC, toAdd)
                 ' Face events found against the merged-away edge no longer hold.
