@@ -176,23 +176,21 @@ Public Class Corner
         End Property
 
         Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-            ' On the first call n is Nothing, so the walk begins at the start corner.
-            If n Is Nothing Then
+            If s Is Nothing Then
+                Return False
+            End If
+            ' On the first call out is Nothing, so the walk begins at the start corner.
+            ' Enumeration ends after a corner with no nextC, or on returning to the start, compared
+            ' by reference.
+            If out Is Nothing Then
                 n = s
+            ElseIf n Is Nothing OrElse s Is n Then
+                Return False
             End If
             out = n
             n = n.nextC
 
-            If s Is Nothing Then
-                Return False
-            End If
-            ' Enumeration ends at a corner with no nextC, or on returning to the start, compared
-            ' by reference.
-            If n Is Nothing Then
-                Return False
-            End If
-
-            Return Not (s Is n)
+            Return True
 
 
         End Function
