@@ -38,6 +38,7 @@ Namespace Tests
 
             ' Parts are compared by position, so the expected list must follow the order
             ' GetPartsInside returns.
+            Microsoft.VisualStudio.TestTools.UnitTesting.Assert.AreEqual(laParts2.Count, laParts1.Count)
             For i = 0 To ExpectedParts.Count - 1
                 Microsoft.VisualStudio.TestTools.UnitTesting.Assert.IsTrue(laParts2(i).Equals2d(laParts1(i), True, 1 / 1000))
             Next
