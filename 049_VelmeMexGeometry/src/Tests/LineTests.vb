@@ -75,7 +75,9 @@ Namespace Tests
 
         Dim IntersetionPoints As New VectorDraw.Geometry.gPoints
         Dim Intersects As Boolean = L.IntersectWith(C, VdConstInters.VdIntOnBothOperands, IntersetionPoints)
-
+        Assert.IsTrue(Intersects)
+        Assert.AreEqual(1, IntersetionPoints.Count)
+        Doc.Dispose()
     End Sub
 
     <TestMethod()> Public Sub RotateWithMatrix()
@@ -86,6 +88,11 @@ Namespace Tests
         Translation.TranslateMatrix(New Point(5, 5).TogPoint)
         L.Transformby(Translation)
         Dim S As New Line(Point.Zero, New Point(0, 1))
+        Assert.IsTrue(Math.Abs(L.StartPoint.x - (S.FromPoint.X + 5)) < 0.000001)
+        Assert.IsTrue(Math.Abs(L.StartPoint.y - (S.FromPoint.Y + 5)) < 0.000001)
+        Assert.IsTrue(Math.Abs(L.EndPoint.x - (S.ToPoint.X + 5)) < 0.000001)
+        Assert.IsTrue(Math.Abs(L.EndPoint.y - (S.ToPoint.Y + 5)) < 0.000001)
+        Doc.Dispose()
     End Sub
 
     <TestMethod()> Public Sub Parallel()
