@@ -123,8 +123,8 @@ Public Class PlaneTests
     <TestMethod>
     Sub AngleWithLine90()
         Dim p1 = New Plane(New Point(0, 0, 0), New Point(1, 0, 0), New Point(1, 1, 0))
-        Dim p2 = New Plane(New Point(0, 0, 0), New Point(0, 0, 1), New Point(0, 1, 1))
-        Dim a = p1.GetAngle(p2)
+        Dim l = New Line(New Point(0, 0, 0), New Point(0, 0, 1))
+        Dim a = p1.GetAngle(l)
         Util.AssertDoublesEqual(System.Math.PI / 2, a)
     End Sub
 
@@ -149,11 +149,12 @@ Public Class PlaneTests
         Assert.IsTrue(l2.Equals3d(New Line(New Point(0, 0, 0), New Point(0, 1, 0))))
     End Sub
 
+    <TestMethod>
     Sub IntersectionWithPlane2()
         Dim p1 = New Plane(New Point(0, 0, 0), New Point(1, 0, 0), New Point(0, 1, 0))
         Dim p2 = New Plane(New Point(0, 0, 0), New Point(1, 1, 0), New Point(1, 1, 1))
         Dim l = p1.GetIntersection(p2)
-        Assert.IsTrue(l.Equals3d(New Line(New Point(0, 0, 0), New Point(0, 1, 0))))
+        Assert.IsTrue(l.Equals3d(New Line(New Point(0, 0, 0), New Point(0.5, 0.5, 0))))
     End Sub
 
     <TestMethod>
