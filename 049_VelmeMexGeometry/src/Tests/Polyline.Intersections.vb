@@ -104,9 +104,9 @@ Public Class PolylineIntersections
 	Sub IntersectWithEnclosing_Horizontal()
 		Dim p1 As Polyline = (New Box(Point.Zero(), New Point(5, 5, 0, -1, -1))).ToPolyline()
 		Dim p2 As Polyline = (New Box(New Point(1, 1, 0, -1, -1), New Point(4, 4, 0, -1, -1))).ToPolyline()
-		Dim is12 As List(Of Polyline) = p1.GetIntersections(p1, False, 0.01)
+		Dim is12 As List(Of Polyline) = p1.GetIntersections(p2, False, 0.01)
 
-		Assert.AreEqual(p1.Serialize(), is12.Single.Serialize())
+		Assert.AreEqual(p2.Serialize(), is12.Single.Serialize())
 	End Sub
 
 	<TestMethodAttribute()>
