@@ -9,8 +9,8 @@ Namespace Tests
         Dim f1 As Polyline = New Polyline({New Point(0, 0, 3), New Point(0, 3, 4), New Point(3, 3, 4), New Point(3, 0, 3)}).Close()
         Dim f2 As Polyline = New Polyline({New Point(0, 3, 3), New Point(0, 4, 5), New Point(2, 4, 5), New Point(2, 3, 3)}).Close()
         Dim faces As Polyline() = {f1, f2}
-        Assert.AreEqual(faces, Polyline.CombineHorizontal(faces))
-        Assert.AreEqual(faces, Polyline.CombineVertical(faces))
+        CollectionAssert.AreEqual(faces, Polyline.CombineHorizontal(faces).ToList)
+        CollectionAssert.AreEqual(faces, Polyline.CombineVertical(faces).ToList)
     End Sub
 
     <TestMethod()> Public Sub ParallelPlanes_NotCoplanar_DoesntCombine()
@@ -19,7 +19,7 @@ Namespace Tests
         Dim f1 As Polyline = New Polyline({New Point(0, 0, 1), New Point(0, 3, 1), New Point(3, 3, 1), New Point(3, 0, 1)}).Close()
         Dim f2 As Polyline = New Polyline({New Point(0, 2, 3), New Point(0, 4, 3), New Point(2, 4, 3), New Point(2, 2, 3)}).Close()
         Dim faces As Polyline() = {f1, f2}
-        Assert.AreEqual(faces, Polyline.CombineHorizontal(faces))
+        CollectionAssert.AreEqual(faces, Polyline.CombineHorizontal(faces).ToList)
     End Sub
 
     <TestMethod()> Public Sub HorizontalTwoTouchingPolylines()
@@ -248,8 +248,8 @@ Namespace Tests
         Dim f2 As Polyline = Polyline.GetFaceFromBaseLine(New Line(New Point(1, 2, 0), New Point(8, 9, 0)), 3, 7)
 
         Dim faces As Polyline() = {f1, f2}
-        Assert.AreEqual(faces, Polyline.CombineHorizontal(faces))
-        Assert.AreEqual(faces, Polyline.CombineVertical(faces))
+        CollectionAssert.AreEqual(faces, Polyline.CombineHorizontal(faces).ToList)
+        CollectionAssert.AreEqual(faces, Polyline.CombineVertical(faces).ToList)
     End Sub
 
 
