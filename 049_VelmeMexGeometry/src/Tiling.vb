@@ -146,10 +146,10 @@ Public Class Tiling
             If LastTile IsNot Nothing Then
                 LastRightX = LastTile.Right
             End If
-            ' The test is strict, so a tile that would end exactly at Width starts a new row. With
-            ' Width 10 and the last tile ending at 6, a tile 4 wide gives 10, which is not less
+            ' A tile that would end exactly at Width still fits. With Width 10 and the last tile
+            ' ending at 6, a tile 4 wide gives 10, which is not more
             ' than 10.
-            If LastRightX + Tile.Width < Width Then
+            If LastRightX + Tile.Width <= Width Then
                 Return True
             End If
             Return False
@@ -190,7 +190,7 @@ Public Class Tiling
             Dim TilingArea As New TilingArea(TilingAreaWidth, 0)
             Result.Add(TilingArea)
             For Each Tile In Tiles
-                If Not TilingArea.FitsAtLeft(Tile) Then
+                If TilingArea.Tiles.Count > 0 AndAlso Not TilingArea.FitsAtLeft(Tile) Then
                     TilingArea = New TilingArea(TilingAreaWidth, 0)
                     Result.Add(TilingArea)
                 End If
