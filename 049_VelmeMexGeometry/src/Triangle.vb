@@ -279,17 +279,17 @@ Public Class Triangle
                                         Optional ByVal ZeroZ As Boolean = False) As gTriangles
         Dim gp As New gPoints
         For Each p As gPoint In pl.VertexList
-            ' With ZeroZ, z is set to 0 on each point taken from pl.VertexList before it is added.
-            If ZeroZ Then p.z = 0
-            gp.Add(p.x, p.y, p.z)
+            ' With ZeroZ, each point taken from pl.VertexList is added with a z of 0.
+            gp.Add(p.x, p.y, If(ZeroZ, 0, p.z))
         Next
         If gp.Count = 0 Then Return New gTriangles
         Dim ts = gp.Triangulate
         ' Unlike Triangulate, this retries with reversed points even when a single triangle
-        ' results. The second result is kept whatever it holds.
+        ' results. The second result is kept unless it holds fewer triangles.
         If ts.Count <= 1 Then
             gp.Reverse()
-            ts = gp.Triangulate
+            Dim retry = gp.Triangulate
+            If retry.Count >= ts.Count Then ts = retry
         End If
         ' The matrix is applied to each triangle after triangulation, so the outline is
         ' triangulated in its own coordinates.
@@ -388,8 +388,8 @@ Public Class Triangle
         ' Checkar si son todos altimétricos
         For Each t In triangles
             If z <> t.p1.Z OrElse
-                z = t.p2.Z OrElse
-                z = t.p3.Z Then altimeter = False
+                z <> t.p2.Z OrElse
+                z <> t.p3.Z Then altimeter = False
 
             lines.AddRange(t.LineSegments)
 
