@@ -148,7 +148,7 @@ Imports VelmeMex.Serialization
             Return NoOfSurfaces * Length
         End Get
         Set(value As Double)
-            _Length.Value = value
+            _Length.Value = value / NoOfSurfaces
         End Set
     End Property
 
