@@ -434,8 +434,8 @@ Public Class AshraeLegacyFunctions
         Else ' //{ envelope }
             cfk = roomEnvelopesDictionary.Item(room.RTFRoomEnvelope)(ncomponent - 1)
             If (ncomponent = 3) Then '//{ radiant + convective, no envelope part }
-                ' Component 3 uses cf = 1.0 and no previous-hour gain term.
-                cfkp = 0.0
+                ' Component 3 uses cf = 1.0, so cfp = fmass and the load follows the gain directly.
+                cfkp = fmass
             Else ' //{ according to eq. 8,9 and Table 1 Appendix D, ASHRAE  }
                 ' Example: Low circulation, floor mass 0, Lite envelope, component 1 gives cfp = 1
                 ' - 0.88 - 0.224 = -0.104.
