@@ -269,16 +269,16 @@ Public Class PsychrometryData
     Public ReadOnly Property OADBulbCoolingFromLibrary() As Double
         Get
             ' -99 is returned for any source other than the two weather-file options. It is also
-            ' returned at peak time when month or hour is not above 1. Callers must treat -99 as
-            ' no value.
+            ' returned at peak time when the month is not above 0 or the hour not above 1. Callers
+            ' must treat -99 as no value.
             Dim toReturn As Double = -99
             Select Case OADataSource
                 Case OAConditionSource.fromWeatherfileatpeaktime
 
-                    ' Only month and hour values above 1 are looked up. Other values leave -99.
-                    If Flat.MonthSpace > 1 And Flat.HourSpace > 1 Then
+                    ' Hour 1 is the value of a flat not yet calculated; it and month 0 leave -99.
+                    If Flat.MonthSpace > 0 And Flat.HourSpace > 1 Then
 
-                        toReturn = Flat.Project.Location.ToAirOfMonth(Flat.MonthSpace).HourlyValues(Flat.HourSpace).DryBulbTemp
+                        toReturn = Flat.Project.Location.ToAirOfMonth(Flat.MonthSpace).HourlyValues(Flat.HourSpace - 1).DryBulbTemp
                     End If
                 Case OAConditionSource.fromWeatherfileMaxdbulb
                     ' The -99 seed is replaced by any real temperature. If the first month is
@@ -298,14 +298,14 @@ Public Class PsychrometryData
     End Property
     Public ReadOnly Property OARHCoolingFromLibrary() As Double
         Get
-            ' -99 stays when the source is not a weather file, when month or hour is not above 1,
-            ' or when no month is read.
+            ' -99 stays when the source is not a weather file, when the month is not above 0 or the
+            ' hour not above 1, or when no month is read.
             Dim toReturn As Double = -99
             Select Case OADataSource
                 Case OAConditionSource.fromWeatherfileatpeaktime 'Flat has aet peak temp and RH hourly values
 
-                    If Flat.MonthSpace > 1 And Flat.HourSpace > 1 Then
-                        toReturn = Flat.Project.Location.ToAirOfMonth(Flat.MonthSpace).HourlyValues(Flat.HourSpace).RelativeHumidity
+                    If Flat.MonthSpace > 0 And Flat.HourSpace > 1 Then
+                        toReturn = Flat.Project.Location.ToAirOfMonth(Flat.MonthSpace).HourlyValues(Flat.HourSpace - 1).RelativeHumidity
                     End If
 
                 Case OAConditionSource.fromWeatherfileMaxdbulb
@@ -335,7 +335,7 @@ Public Class PsychrometryData
     End Property
     ''' <summary>
     ''' Month used for the outdoor peak. At peak time this is Flat.MonthSpace as stored, without the
-    ''' above-1 check used for the temperature. For the maximum dry-bulb option it is the first
+    ''' check used for the temperature. For the maximum dry-bulb option it is the first
     ''' month reaching the period's highest temperature. Otherwise it is -1.
     ''' </summary>
     Private ReadOnly Property nOAMonthMaxTDb As Integer
@@ -479,7 +479,7 @@ Public Class PsychrometryData
     ''' </summary>
     Public ReadOnly Property OAFlowRateCalculatedFromRooms As Double
         Get
-            Dim toReturn As Integer
+            Dim toReturn As Double
             Dim Rooms = Flat.Project.Rooms(Me.Flat, Nothing).Where(Function(r) r.ArchRoom.IsAirConditioned)
             toReturn = Rooms.Sum(Function(r) r.VentilationSum)
             Return toReturn
