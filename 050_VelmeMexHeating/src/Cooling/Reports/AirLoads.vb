@@ -299,7 +299,7 @@ Public Class AirLoads : Inherits VelmeMex.Documents.Section
             .AddCell(_strings.LocalizedString("AirFlow"), , , , , 1, 1)
             .AddCell(_strings.LocalizedString("Schedule"), , , , , 1, 2)
 
-            .AddCells({"[m2]", "[m3]", "[m3/h]"})
+            .AddCells({_unitA, _unitV, _unitQ})
 
             .Cell_ActiveBackColor = Nothing
 
