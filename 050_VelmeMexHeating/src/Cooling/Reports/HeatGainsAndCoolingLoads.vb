@@ -65,6 +65,8 @@ Public Class HeatGainsAndCoolingLoads
 
         Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmall")))
 
+        Dim printedAny As Boolean = False
+
         For Each r In rooms
             ' Rooms without a Flat are skipped because the bookmark and the body table both read
             ' Flat.Name.
@@ -74,6 +76,11 @@ Public Class HeatGainsAndCoolingLoads
                     Dim rows = r.GetCalculationResults(m).ToResultRows(_project.Units.Unit_Power).ToList
 
                     If rows.Count > 0 Then
+                        ' Adds a page break between printed blocks, before each block but the first,
+                        ' so the section does not end on a blank page.
+                        If printedAny Then Me.Content.Add(New PageBreak)
+                        printedAny = True
+
                         Me.Content.Add(New Bookmark(String.Format("{0} , {1} , {2} , {3}", Me.Title, r.ArchRoom.Flat.Name, r.ArchRoom.Name, Localization.Base.GetMonthName21(m, Application.Current.Language)), _doc.GetStyle(Style.StyleType.BookmarkHeading1)))
 
                         Me.Content.Add(Me.GetHeaderTable())
@@ -81,10 +88,6 @@ Public Class HeatGainsAndCoolingLoads
                         Me.Content.Add(New Paragraph(" ", _doc.GetStyle("ExtraSmallLabel")))
 
                         Me.Content.Add(Me.GetBodyTable(Nothing, r, rows))
-
-                        ' Adds a page break between blocks but not after the final room and month,
-                        ' so the section does not end on a blank page.
-                        If r IsNot rooms.Last OrElse m <> months.Last Then Me.Content.Add(New PageBreak)
                     End If
                 Next
             End If
