@@ -190,7 +190,7 @@ Namespace Cooling.Reports
                 .AddCell(_strings.LocalizedString("TimeSchedule"), rowSpan:=2)
                 ' Fills the four columns the row above left open (Area, sensible, latent,
                 ' radiant). Rowspan cells already cover the other six.
-                .AddCells({_unitA, _unitP, _unitP, "[%]"})
+                .AddCells({"[m2]", "[W]", "[W]", "[%]"})
                 ' Cleared so data rows are not shaded like the header.
                 .Cell_ActiveBackColor = Nothing
 
