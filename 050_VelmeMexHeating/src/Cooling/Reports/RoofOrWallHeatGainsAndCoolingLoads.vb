@@ -210,7 +210,7 @@ Namespace Cooling.Reports
         .AddCell("Ψυκτικό φορτίο")
         .AddCell("Ανηγμένο Ψυκτικό φορτίο")
 
-        .AddCells({"", "", "OADB", "Te", "SHGF", "Q<sub>hg</sub>", "q<sub>hg</sub>", "Q<sub>glass,sol</sub>", "q<sub>glass,sol</sub>"})
+        .AddCells({"", "", "OADB", "Te", "SHGF", "Q<sub>hg</sub>", "q<sub>hg</sub>", "Q<sub>cl</sub>", "q<sub>cl</sub>"})
         .AddCells({"", "", "[C]", "[C]", _unitPa, _unitP, _unitPa, _unitP, _unitPa})
 
         ' The back colour is cleared so only the header rows are shaded. Style and alignment carry
