@@ -197,7 +197,7 @@ Namespace Cooling.Reports
                 .AddCell("Προς σημείο", , , , , , 3)
                 .AddCell("Λέξη κλειδί", , , , , , 3)
                 .AddCell("Περιγραφή", , , , , , 3)
-                .AddCells({"Θερμοκ. ξηρού β.", "Λόγος Υγρασίας", "Απόλυτη Υγρασία", "Θερμοκ. υγρού β.", "Ενθαλπία", "Διαφορά θερμοκ."})
+                .AddCells({"Θερμοκ. ξηρού β.", "Λόγος Υγρασίας", "Σχετική Υγρασία", "Θερμοκ. υγρού β.", "Ενθαλπία", "Διαφορά θερμοκ."})
                 .AddCells({"(Tdbub)", "(W)", "(RH)", "(Twbub)", "(H)", "(ΔT)"})
                 .AddCells({_unitTw, "[g/kg]", "[%]", _unitTw, "[kj/kg]", _unitTw})
                 ' Heading colour is cleared so data rows have no back colour. Right alignment
