@@ -248,7 +248,7 @@ Namespace Cooling.Reports
 
                 ' Every summary row is a 13-column label plus a 2-column value, which keeps the
                 ' 15-column layout.
-                table.AddCell(Applications.SimpleLocalization.L("Maximum Appearing Thermal Losses Zone 1 (COIL) [Watt]", "Μέγιστες εμφανιζόμενες θερμικές απώλειες Ζώνης (COIL) [Watt]"), Nothing, Nothing,
+                table.AddCell(Applications.SimpleLocalization.L("Maximum Appearing Thermal Losses Zone (COIL) [Watt]", "Μέγιστες εμφανιζόμενες θερμικές απώλειες Ζώνης (COIL) [Watt]"), Nothing, Nothing,
                               Style.HorizontalAlignments.Right,
                               Style.VerticalAlignments.Middle, 13, 1)
 
@@ -256,7 +256,7 @@ Namespace Cooling.Reports
                 table.AddCell(.Lines.Sum(Function(line) line.FHL).ToString("N0"), Nothing, Nothing,
                                Style.HorizontalAlignments.Center,
                                Style.VerticalAlignments.Middle, 2, 1)
-                table.AddCell(Applications.SimpleLocalization.L("Maximum Displayed Cooling Load Zone 1 (COIL) [Watt]", "Μέγιστο εμφανιζόμενο ψυκτικό φορτίο Ζώνης (COIL) [Watt]"), Nothing, Nothing,
+                table.AddCell(Applications.SimpleLocalization.L("Maximum Displayed Cooling Load Zone (COIL) [Watt]", "Μέγιστο εμφανιζόμενο ψυκτικό φορτίο Ζώνης (COIL) [Watt]"), Nothing, Nothing,
                              Style.HorizontalAlignments.Right,
                              Style.VerticalAlignments.Middle, 13, 1)
 
@@ -295,7 +295,7 @@ Namespace Cooling.Reports
                             -1,
                             Style.VerticalAlignments.Middle, 8, 1)
 
-                .AddCells({"Ζώνη", "Ποσοστό Νωπού αέρα", "UnitQ1", "UnitQ1", "UnitA1", "UnitP1", "Επιφάνεια", "Όγκος"},
+                .AddCells({"Ζώνη", "Ποσοστό Νωπού αέρα", _unitQ, _unitQ, _unitA, _unitP, "Επιφάνεια", "Όγκος"},
                             Nothing, Nothing,
                             -1,
                             Style.VerticalAlignments.Middle, 1, 1)
