@@ -362,7 +362,7 @@ Public Class EN12831
                 If surface.AdjacentSpace IsNot Nothing Then
                     coeffText &= " " & surface.AdjacentSpace.Name
                 Else
-                    coeffText &= L("Not selected", "Δεν έχει επιλεγεί")
+                    coeffText &= " " & L("Not selected", "Δεν έχει επιλεγεί")
                 End If
 
             Case SurfaceHeatingType.ToGround
@@ -371,7 +371,11 @@ Public Class EN12831
 
             Case SurfaceHeatingType.ToHeatedSpace_DifferentTemperature
 
-                coeffText = $"fij = (θint,i - θajd) / (θint,i - θe) = ({room.Thita_I.ToString("N0")} - {surface.AdjacentSpace.Thita_i.ToString("N0")}) / ({room.Thita_I.ToString("N0")} - {room.Project.HeatingSettings.THITA_e.ToString("N0")})"
+                If surface.AdjacentSpace IsNot Nothing Then
+                    coeffText = $"fij = (θint,i - θajd) / (θint,i - θe) = ({room.Thita_I.ToString("N0")} - {surface.AdjacentSpace.Thita_i.ToString("N0")}) / ({room.Thita_I.ToString("N0")} - {room.Project.HeatingSettings.THITA_e.ToString("N0")})"
+                Else
+                    coeffText = "fij " & L("of the adjacent space", "του όμορου χώρου") & " " & L("Not selected", "Δεν έχει επιλεγεί")
+                End If
 
             Case SurfaceHeatingType.ToHeatedSpace
 
@@ -738,7 +742,7 @@ Public Class EN12831
             ' The tolerance 0.1 hides differences smaller than that between the raw and
             ' constrained B'.
             If Not TSystem.Double.AreEqual(surface.BValue, surface.ConstrainedBValue, 0.1) Then
-                sb_as.AppendLine($"To B' λαμβάνεται ίσο με {surface.ConstrainedBValue} γιατί βρίσκεται εκτός των ορίων [2, 50]")
+                sb_as.AppendLine(TSystem.SimpleLocalization.L($"B' is taken equal to {surface.ConstrainedBValue} because it lies outside the limits [2, 50]", $"To B' λαμβάνεται ίσο με {surface.ConstrainedBValue} γιατί βρίσκεται εκτός των ορίων [2, 50]", language))
             End If
         Else 'wall
             sb_as.AppendLine("B' = 0 m")
