@@ -278,7 +278,7 @@ Public Class BufferTank
     ''' </summary>
     Public ReadOnly Property LegendWidth As Double
         Get
-            Return 12.0R * Me.LegendTextHeight
+            Return 12.0R * Me.LegendTextHeightFinal
         End Get
     End Property
 
@@ -315,7 +315,7 @@ Public Class BufferTank
     Protected Function GetLegendBoundingBox() As Box
         ' The 1.7 factor is the line pitch as a multiple of the text height. It leaves space
         ' between the legend lines.
-        Dim tH = Me.LegendTextHeight * 1.7
+        Dim tH = Me.LegendTextHeightFinal * 1.7
 
         Dim H = Me.LegendLines * tH
 
@@ -373,7 +373,7 @@ Public Class BufferTank
 
             Dim res As New List(Of TSystem.Triple(Of String, String(), Color))
             res.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupBasicData",
-                                                                   {"Name", "FlatName", "CONNECTION_PIPE1", "CONNECTION_PIPE2", "Model.BufferTankTable._NumberOfHeatExchangers"},
+                                                                   {"Name", "FlatName", "CONNECTION_PIPE1", "CONNECTION_PIPE2", "Model.BufferTankTable.NumberOfHeatExchangers"},
                                                                    groupsDictionary("GridGroupBasicData")))
 
             res.Add(New TSystem.Triple(Of String, String(), Color)("GridGroupBIMModelData",
@@ -1024,11 +1024,11 @@ Public Class BufferTank
 
             Me._PipeLinks.Clear()
 
-            ' The source pair a1/a2 takes the first incoming pipe and the first outgoing pipe.
+            ' The source pair a1/a2 takes the first incoming pipe and the source route's pipe leaving this tank.
             ' Each link is created with its partner, so l2 receives l1 in its constructor and
             ' l1.Pair is set afterwards to close the pairing both ways.
             Dim l1 As New PipeLink(Me, Me.ConnectionPort_a1_InletOnModel, Me._InletAccessoriesPort_a1, Me.GetIncomingPipes.FirstOrDefault, Nothing)
-            Dim l2 As New PipeLink(Me, Me.ConnectionPort_a2_OutletOnModel, Me._OutletAccessoriesPort_a2, Me.GetOutgoingPipes.FirstOrDefault, l1)
+            Dim l2 As New PipeLink(Me, Me.ConnectionPort_a2_OutletOnModel, Me._OutletAccessoriesPort_a2, Me.GetSourceReturnPipe(), l1)
             l1.Pair = l2
 
             Me._PipeLinks.AddRange({l1, l2})
@@ -1273,6 +1273,15 @@ Public Class BufferTank
         End If
 
         Return res
+    End Function
+
+    Private Function GetSourceReturnPipe() As ConnectionPipe
+        If Me.IncomingPipeRoute IsNot Nothing Then
+            For Each p As ConnectionPipe In Me.IncomingPipeRoute.GetPipes(PipeRunningFluid.All)
+                If p.FromElement Is Me Then Return p
+            Next
+        End If
+        Return Nothing
     End Function
 
     ''' <summary>
