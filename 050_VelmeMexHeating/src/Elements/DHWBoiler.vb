@@ -249,7 +249,7 @@ Public Class DHWBoiler
     Public ReadOnly Property LOWER_PIPE() As String
         Get
             ' Both exchangers report the same PipeRoute.
-            Return If(Me.PipeRoute IsNot Nothing, Me.PipeRoute.Model.Name, "Not connected yet !!")
+            Return If(Me.PipeRoute?.Model?.Name, "Not connected yet !!")
         End Get
     End Property
     Private _LOWER_PIPESchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "", Decimal.MinValue, , 1, , , False, "Cat_LowerHeatExchanger", SchemaInfo.PropType.GetProduct)
