@@ -84,7 +84,7 @@ Namespace Elements
 
         Public ReadOnly _QH_textSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "QH", "", Decimal.MinValue, Decimal.MaxValue, 1, "", "", False, "Cat_HeatingPower", 20, False, "")
 
-        Public ReadOnly _QC_textSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "QH", "", Decimal.MinValue, Decimal.MaxValue, 1, "", "", False, "Cat_CoolingPower", 20, False, "")
+        Public ReadOnly _QC_textSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "QC", "", Decimal.MinValue, Decimal.MaxValue, 1, "", "", False, "Cat_CoolingPower", 20, False, "")
 
         Public _ModelBrandNameSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "", "", Decimal.MinValue, Decimal.MaxValue, 1, "", "", False, "Cat_Model", 20, False, "")
 
