@@ -556,7 +556,7 @@ Namespace Elements
             Dim res As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
 
             '2. add the legend boundingbox
-            If (Me.IndoorLegendBoundingBox.IsPointInside(mouseDownPoint)) Then
+            If (Me.IndoorLegendVisible AndAlso Me.IndoorLegendBoundingBox.IsPointInside(mouseDownPoint)) Then
                 ' The checks run in a fixed order: indoor legend, indoor unit, outdoor legend,
                 ' then outdoor unit. Where boxes overlap, the earlier one wins.
                 res.Add(Me.IndoorLegendBoundingBox.ToPolyline.ToVdPolyline(Document, color))
