@@ -317,11 +317,11 @@ Namespace Elements
                                    "Q2",
                                    String.Format("Q50/30={0}", Q50_30),
                                    "L",
-                                   String.Format("{0:N0} {1}", Length, UnitkW),
+                                   String.Format("{0:N0} {1}", Length, UnitDim),
                                    "H",
-                                   String.Format("{0:N0} {1}", Height, UnitkW),
+                                   String.Format("{0:N0} {1}", Height, UnitDim),
                                    "D",
-                                   String.Format("{0:N0} {1}", Depth, UnitkW)
+                                   String.Format("{0:N0} {1}", Depth, UnitDim)
                                   )
             End Get
         End Property
