@@ -429,11 +429,11 @@ Namespace Elements
             Get
                 Dim el As New List(Of ElementError)
                 For Each p In ConnectedPipes
-                    ' The rule enforced here is that a return pipe must not end at this element
-                    ' and a supply pipe must not start from it. Only one error is reported per
+                    ' The rule enforced here is that a supply pipe must not end at this element
+                    ' and a return pipe must not start from it. Only one error is reported per
                     ' element, however many pipes break the rule.
-                    If (p.PipeFluid = PipeRunningFluid.Return AndAlso p.ToElement Is Me) OrElse
-                       (p.PipeFluid = PipeRunningFluid.Supply AndAlso p.FromElement Is Me) Then
+                    If (p.PipeFluid = PipeRunningFluid.Supply AndAlso p.ToElement Is Me) OrElse
+                       (p.PipeFluid = PipeRunningFluid.Return AndAlso p.FromElement Is Me) Then
                         el.Add(New ElementError(Me, $"{Name} wrong pipe flow connection.", Point))
                         Exit For
                     End If
@@ -638,9 +638,9 @@ Namespace Elements
             Implements IPipeConnectable.GetIncomingPipes
             Dim cnpis As New ExtendedList(Of Piping.Elements.ConnectionPipe)
             If PipeRoute IsNot Nothing Then
-                ' At most one pipe is returned: the first supply pipe of this element's route that
+                ' At most one pipe is returned: the first return pipe of this element's route that
                 ' ends here. Empty when there is no route.
-                For Each cnpi In PipeRoute.GetPipes(PipeRunningFluid.Supply)
+                For Each cnpi In PipeRoute.GetPipes(PipeRunningFluid.Return)
                     If cnpi.ToElement Is Me Then cnpis.Add(cnpi) : Exit For
                 Next
             End If
