@@ -353,7 +353,8 @@ Namespace Elements
                     End If
             End Select
 
-            ' Q is derived from LG, not from _G. Branches that only set _G directly leave LG at 0.
+            ' Q is derived from the stored flow G, so branches that only set _G directly are included.
+            LG = Project.Units.Convert(Me.G, VelmeMex.Units.ViewUnit.WaterFlowRate) * 1000
             LQ = Piping.Calculations.Hydraulics.FindWaterHeatLoad(LG, Lsigma)
             _Q.Value = Units.UnitConverter.Convert(LQ, VelmeMex.Units.ViewUnit.HeatLoad, _Q.ViewUnit)
             ' Sizing reads Me.G, so it must follow the flow assignment above.
