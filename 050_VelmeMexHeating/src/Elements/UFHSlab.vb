@@ -228,7 +228,7 @@ Public Class UFHSlab
     End Sub
     Public Overrides Function IsPointInside(ByVal p As VelmeMex.Geometry.Point, Optional ByVal Threshold As Double = 0.05) As Boolean
 		' The bounding box test is cheap and rejects far points before the polygon test.
-		If BoundingBox.IsPointInside(p, 0) AndAlso PerimeterPline.Includes(p) Then
+		If BoundingBox.IsPointInside(p, Threshold) AndAlso (PerimeterPline.Includes(p) OrElse PerimeterPline.IsPointOnPolyline(p, Threshold)) Then
 			Return True
 		End If
 		Return False
