@@ -50,7 +50,7 @@ Namespace Elements
 
         Public Sub New(ByVal point As Point, ByVal angleInDegrees As Double, ByVal model As UFHPlateModel)
             _Pt = New Point(point)
-            ' The Angle setter never sets NeedsUpdate; the flag is raised explicitly below.
+            ' The Angle setter raises NeedsUpdate too; the flag is raised again below once the model is set.
             Angle = angleInDegrees
             _Model.Obj = model
             NeedsUpdate = True
@@ -139,6 +139,7 @@ Namespace Elements
             End Get
             Set(value As Double)
                 _Angle.Value = value
+                Me.NeedsUpdate = True
             End Set
         End Property
 
@@ -429,12 +430,12 @@ Namespace Elements
                             _EntryPoints.Add(New Point(croppedPline2.VertexesEditable.LastItem))
                         End If
                     Next
-                    'Junctions
-                    For Each sn In Model.InnerSnaps
-                        If merged.Includes(sn) Then
-                            _Junctions.Add(New Point(sn))
-                        End If
-                    Next
+                Next
+                'Junctions
+                For Each sn In Model.InnerSnaps
+                    If merged.Includes(sn) Then
+                        _Junctions.Add(New Point(sn))
+                    End If
                 Next
 
 
