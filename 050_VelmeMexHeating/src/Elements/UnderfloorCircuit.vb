@@ -1902,9 +1902,15 @@ Namespace Elements
         ''' Displaces the underfloor circuit element by moving the perimeter polyline and legend point along the specified line.
         ''' </summary>
         Public Overrides Sub Displace(ByVal DisplacementVector As Line)
-            ' Only the perimeter and the legend point move. In Auto mode the cached pipe polylines
-            ' stay where they are until CalculateReturnAndSupplyPolylines runs again.
-            PerimeterPolyline = PerimeterPolyline.GetDisplaced(DisplacementVector)
+            ' In Auto mode only the perimeter and the legend point move, and the cached pipe
+            ' polylines stay where they are until CalculateReturnAndSupplyPolylines runs again.
+            ' In freehand mode the circuit path moves and its outline is derived again.
+            If PipeDefinition = PipeLineDefinitions.Auto Then
+                PerimeterPolyline = PerimeterPolyline.GetDisplaced(DisplacementVector)
+            Else
+                CircuitPolyline = CircuitPolyline.GetDisplaced(DisplacementVector)
+                _CalculatedPerimPline = Nothing
+            End If
             LegendPoint.Displace(DisplacementVector)
         End Sub
 
@@ -3284,6 +3290,7 @@ Namespace Elements
                                         OutPled.Vertexes.Add(Polyline.Vertexes(k))
                                 End Select
                             Next
+                            Exit For
                         Else
                             ' If didn't find an intersection in the polyline
                             ' we didn't delete the two vertices that their's dichotomus where outside the Polyline
@@ -3726,6 +3733,8 @@ Namespace Elements
                     ' SingleOrDefault throws if more than one connected route ends at the fitting;
                     ' Nothing ends the walk.
                     pr = fitting.ConnectedPipeRoutes.SingleOrDefault(Function(x) x.ToElement Is fitting)
+                Else
+                    Exit While
                 End If
             End While
             ' The list is reversed so that the route nearest the heat generator comes first and
