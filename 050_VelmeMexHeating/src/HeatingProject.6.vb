@@ -314,8 +314,6 @@ Partial Public Class HeatingProject
         Else
             doc.Sections.Add(New HeatLossesDetailsDIN4701(doc, Me, Nothing))
         End If
-        Dim temp = System.IO.Path.GetTempFileName.Replace(".tmp", ".pdf")
-
         PDFConverter.ProduceAndShow(doc, "", License.Instance.WatermarkText1)
     End Sub
 
