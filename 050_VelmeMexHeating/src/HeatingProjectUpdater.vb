@@ -74,22 +74,25 @@ Public Class HeatingProjectUpdater
             ' rewritten but not normalized, and no SchemaVersion is stamped, so the next run
             ' starts from the file's old version again.
             If HeatProj Is Nothing Then Return False
-            HeatProj.Initialize()
-            ' This flag is shared by the three normalizations below, so
-            ' UpdateAllAccessoriesFromLibrary runs at most once per upgrade.
-            Dim UpdatedAccessories As Boolean = False
+            Try
+                HeatProj.Initialize()
+                ' This flag is shared by the three normalizations below, so
+                ' UpdateAllAccessoriesFromLibrary runs at most once per upgrade.
+                Dim UpdatedAccessories As Boolean = False
 
-            If SchemaVersion < New Version(1, 0, 0, 3) Then success = success And ApplyVersion_1_0_0_3_Normalization(HeatProj, errors, UpdatedAccessories)
-            If SchemaVersion < New Version(1, 0, 0, 4) Then success = success And ApplyVersion_1_0_0_4_Normalization(HeatProj, errors, UpdatedAccessories)
-            If SchemaVersion < New Version(1, 0, 1, 0) Then success = success And ApplyVersion_1_0_1_0_Normalization(HeatProj, errors, UpdatedAccessories)
-            If SchemaVersion < New Version(1, 0, 1, 1) Then success = success And ApplyVersion_1_0_1_1_Normalization(HeatProj, errors)
+                If SchemaVersion < New Version(1, 0, 0, 3) Then success = success And ApplyVersion_1_0_0_3_Normalization(HeatProj, errors, UpdatedAccessories)
+                If SchemaVersion < New Version(1, 0, 0, 4) Then success = success And ApplyVersion_1_0_0_4_Normalization(HeatProj, errors, UpdatedAccessories)
+                If SchemaVersion < New Version(1, 0, 1, 0) Then success = success And ApplyVersion_1_0_1_0_Normalization(HeatProj, errors, UpdatedAccessories)
+                If SchemaVersion < New Version(1, 0, 1, 1) Then success = success And ApplyVersion_1_0_1_1_Normalization(HeatProj, errors)
 
-            ' The version passed in by the caller is stamped, not the highest step applied.
-            ' The next upgrade skips every step below that value.
-            HeatProj.SchemaVersion = CurrentSchemaVersion.ToString
+                ' The version passed in by the caller is stamped, not the highest step applied.
+                ' The next upgrade skips every step below that value.
+                HeatProj.SchemaVersion = CurrentSchemaVersion.ToString
 
-            HeatProj.Save(XmlFile)
-            HeatProj.Unlock()
+                HeatProj.Save(XmlFile)
+            Finally
+                HeatProj.Unlock()
+            End Try
         Catch ex As Exception
             success = False
             ' Messages are joined with CRLF. Only this Catch adds to errors, because the step
