@@ -141,8 +141,7 @@ Namespace Libraries
                 End Select
             End Get
             Set(ByVal Value As String)
-                ' Writing under an unlisted language matches no case, so no name field is changed
-                ' and the value is dropped.
+                ' Writing under an unlisted language sets the English name, which the getter reads.
                 Select Case Application.Current.Language.ToLowerInvariant()
                     Case "greek" : Me.NameGreek = Value
                     Case "czech" : Me.NameCzech = Value
@@ -165,6 +164,7 @@ Namespace Libraries
                     Case "spanish" : Me.NameSpanish = Value
                     Case "swedish" : Me.NameSwedish = Value
                     Case "turkish" : Me.NameTurkish = Value
+                    Case Else : Me.NameEnglish = Value
                 End Select
             End Set
         End Property
