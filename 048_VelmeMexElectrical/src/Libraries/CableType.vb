@@ -797,8 +797,8 @@ Namespace Libraries
                 End Select
             End Get
             Set(ByVal Value As String)
-                ' There is no Case Else here, so setting Name under a language that is not listed
-                ' changes nothing.
+                ' Setting Name under a language that is not listed sets the English name, which
+                ' the getter reads.
                 Select Case VelmeMex.Applications.Application.Current.Language.ToLowerInvariant
                     Case "greek" : Me.NameGreek = Value
                     Case "czech" : Me.NameCzech = Value
@@ -821,6 +821,7 @@ Namespace Libraries
                     Case "spanish" : Me.NameSpanish = Value
                     Case "swedish" : Me.NameSwedish = Value
                     Case "turkish" : Me.NameTurkish = Value
+                    Case Else : Me.NameEnglish = Value
                 End Select
             End Set
         End Property
@@ -1047,6 +1048,7 @@ Namespace Libraries
                     Case "spanish" : Me.ApplicationSpanish = Value
                     Case "swedish" : Me.ApplicationSwedish = Value
                     Case "turkish" : Me.ApplicationTurkish = Value
+                    Case Else : Me.ApplicationEnglish = Value
                 End Select
             End Set
         End Property
