@@ -915,9 +915,8 @@ End Property
             End Select
         End Get
         Set(value As String)
-            ' Languages not listed fall through to the empty Case Else, so the value is dropped
-            ' while the getter reads NameEnglish. For example, with Language "Klingon", setting
-            ' Name to "X" and reading it back gives the unchanged English name.
+            ' Languages not listed fall through to Case Else and set NameEnglish, which the getter
+            ' reads.
             ' ToLower(InvariantCulture) gives the same result as ToLowerInvariant in the getter,
             ' so both blocks match the same spellings. Adding a language means adding a Case to
             ' both Select blocks.
@@ -965,7 +964,7 @@ End Property
                 Case "turkish"
                     NameTurkish = value
                 Case Else
-                    ''Do nothing
+                    NameEnglish = value
             End Select
         End Set
     End Property
