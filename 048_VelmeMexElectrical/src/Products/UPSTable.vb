@@ -178,8 +178,8 @@ Namespace Products
             ' This picks the first match in table order, not the smallest power of at least 10.
             ' With models of 5, 15 and 12 kVA it returns 15.
             Dim m As UPSModel = UPSModels.FirstOrDefault(Function(m1) m1.KVA >= 10.0)
-            ' On an empty table Last() throws InvalidOperationException.
-            Return (If(m Is Nothing, UPSModels.Last(), m))
+            ' On an empty table Nothing is returned.
+            Return (If(m Is Nothing, UPSModels.LastOrDefault(), m))
         End Function
 
 #End Region
