@@ -171,14 +171,14 @@ Public Class TransformerTable
     ''' <summary>
     ''' Returns the first model, in catalogue order, whose KVA reaches the threshold: 500 when V1
     ''' exceeds 1, otherwise 10. Example: V1 20 with models 250, 400, 630 and 1000 gives 630. When
-    ''' no model reaches the threshold the last model is returned, and an empty table makes Last
-    ''' throw.
+    ''' no model reaches the threshold the last model is returned, and an empty table returns
+    ''' Nothing.
     ''' </summary>
     Public Overrides Function GetDefaultModel() As VelmeMex.Products.Model
         If V1 > 1 Then
-            Return If(TransformerModels.FirstOrDefault(Function(m) m.KVA >= 500), TransformerModels.Last)
+            Return If(TransformerModels.FirstOrDefault(Function(m) m.KVA >= 500), TransformerModels.LastOrDefault)
         Else
-            Return If(TransformerModels.FirstOrDefault(Function(m) m.KVA >= 10), TransformerModels.Last)
+            Return If(TransformerModels.FirstOrDefault(Function(m) m.KVA >= 10), TransformerModels.LastOrDefault)
         End If
     End Function
 
