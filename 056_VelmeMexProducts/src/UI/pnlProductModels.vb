@@ -118,7 +118,7 @@ Public Class pnlProductModels
             Case "gridexporttoexcel", "exportexcel"
                 Grids.ExportDBGridToExcel(Me.GridModels, "")
             Case "gridautosizecolumns", "columnautofit"
-                Me.GridModels.DisplayLayout.PerformAutoResizeColumns(False, UltraWinGrid.PerformAutoSizeType.None, UltraWinGrid.AutoResizeColumnWidthOptions.IncludeHeader Or UltraWinGrid.AutoResizeColumnWidthOptions.IncludeCells Or UltraWinGrid.AutoResizeColumnWidthOptions.IncludeSummaryRows)
+                Me.GridModels.DisplayLayout.PerformAutoResizeColumns(False, UltraWinGrid.PerformAutoSizeType.AllRowsInBand, UltraWinGrid.AutoResizeColumnWidthOptions.IncludeHeader Or UltraWinGrid.AutoResizeColumnWidthOptions.IncludeCells Or UltraWinGrid.AutoResizeColumnWidthOptions.IncludeSummaryRows)
             Case "cut", Me.cmnuCutModels.Name.ToLowerInvariant
                 Me.pnlProducts.ClipboardCopyModels(True, Me.GridModels, Me._xModels)
             Case "copy", Me.cmnuCopyModels.Name.ToLowerInvariant
