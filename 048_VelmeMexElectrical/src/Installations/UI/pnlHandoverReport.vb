@@ -82,7 +82,7 @@ Public Class pnlHandoverReport
     Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
         Dim commands As New Dictionary(Of String, Action)
         commands.Add("gridexporttoexcel", Sub() VelmeMex.WindowsForms.Infragistics.Grids.ExportDBGridToExcel(HandoverReportGrid, ""))
-        commands.Add("gridautosizecolumns", Sub() HandoverReportGrid.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.None, Infragistics.Win.UltraWinGrid.AutoResizeColumnWidthOptions.All))
+        commands.Add("gridautosizecolumns", Sub() HandoverReportGrid.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.AllRowsInBand, Infragistics.Win.UltraWinGrid.AutoResizeColumnWidthOptions.All))
         commands.Add("printhandoverreport60364", Sub() PrintHandover60364(ReportDestination.Screen))
         ' Keys are matched in lower case, so callers may use any casing. An unknown command does
         ' nothing, and the result is False for every command, handled or not.
