@@ -24,6 +24,10 @@ Partial Public Class pnlLibCircuits
 #End Region
 
 #Region "MEMBER VARIABLES"
+    ''' <summary>
+    ''' Drawing mouse pointer, created once and reused by every draw.
+    ''' </summary>
+    Private Shared _DrawingCursor As Cursor
 #End Region
 
 #Region "PRIVATE METHODS"
@@ -103,7 +107,12 @@ Partial Public Class pnlLibCircuits
         If Not Feeder Is Nothing Then
             _Sketcher.DrawLibFeeder(Feeder)
             ' The cursor is set again on every draw with a circuit.
-            VD.SetCustomMousePointer(New Cursor(VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon))
+            If _DrawingCursor Is Nothing Then
+                Using Bmp As System.Drawing.Bitmap = VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap
+                    _DrawingCursor = New Cursor(Bmp.GetHicon)
+                End Using
+            End If
+            VD.SetCustomMousePointer(_DrawingCursor)
             VD.ActiveDocument.ShowUCSAxis = False
             VD.ActiveDocument.ZoomExtents()
             ' Scales the view after ZoomExtents has fitted the sketch.
