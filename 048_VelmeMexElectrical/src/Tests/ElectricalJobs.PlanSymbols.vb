@@ -351,6 +351,21 @@ Namespace Tests
             IO.File.Delete(file)
         End Sub
 
+        ''' <summary>A PV array's shadow is sketched while the sun is up and not at midnight.</summary>
+        <TestMethod()> Public Sub PVArrayCastsAShadowOnlyWhileTheSunIsUp()
+            Dim project As New ElectricalProject("Job PV shadow", ElectricalStandard.HD384, "")
+            Dim array As New PVArray_Symbol(New Point(0, 0, 0), project)
+            Dim solar = project.Building.SolarSettings
+            Dim doc As New VelmeMex.Drawings.Document()
+            solar.SketchSolarShadings = False
+            Dim unshaded = array.GetSketch3D(doc.vdDoc, False).Figures.Count
+            solar.SketchSolarShadings = True
+            solar.SolarTime = "12:00"
+            Assert.IsTrue(array.GetSketch3D(doc.vdDoc, False).Figures.Count > unshaded)
+            solar.SolarTime = "0:00"
+            Assert.AreEqual(unshaded, array.GetSketch3D(doc.vdDoc, False).Figures.Count)
+        End Sub
+
         ''' <summary>The string's monthly output chart, its one series unlabelled, lies where its axes are: its legend adds no far border.</summary>
         <TestMethod()> Public Sub PVOutputChartLiesWithinItsAxes()
             Dim doc As New VelmeMex.Drawings.Document()
