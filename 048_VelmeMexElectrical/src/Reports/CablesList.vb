@@ -52,7 +52,7 @@ Namespace Reports
 			Dim sPage As String = L("Page", "Σελίδα")
 			Dim sOf As String = L("of", "από")
 
-			MyBase.InitializeHeaderFooterForProjectReport(_doc, Nothing, _OfficeName, _FooterDate, _ProjectName, sPage, sOf)
+			MyBase.InitializeHeaderFooterForProjectReport(_doc, _Logo, _OfficeName, _FooterDate, _ProjectName, sPage, sOf)
 
 		End Sub
 
