@@ -39,7 +39,7 @@ Namespace Reporting
    Dim rfh As String = Applications.SimpleLocalization.L("Page", rfPage)
    Dim rff As String = Applications.SimpleLocalization.L("from", rfFrom) '  "από"
 
-   MyBase.InitializeHeaderFooterForProjectReport(_Doc, Nothing, _OfficeName, _FooterDate, _ProjectName, rfh, rff)
+   MyBase.InitializeHeaderFooterForProjectReport(_Doc, _Logo, _OfficeName, _FooterDate, _ProjectName, rfh, rff)
   End Sub
 
   Public Sub FillContent() Implements IDeferredProduction.FillContent
