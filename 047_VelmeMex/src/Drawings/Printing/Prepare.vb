@@ -37,7 +37,10 @@ Public Class Prepare
             Next
         End If
         ' Both corners are required. A form with only one corner tag gets no logo.
-        If mySpot1 Is Nothing OrElse mySpot2 Is Nothing Then Exit Sub
+        If mySpot1 Is Nothing OrElse mySpot2 Is Nothing Then
+            LogoImage.Dispose()
+            Exit Sub
+        End If
         Dim myBox = New Geometry.Box(mySpot1, mySpot2)
         Dim LogoWidth As Double = LogoImage.Width
         Dim LogoHeight As Double = LogoImage.Height
@@ -53,6 +56,7 @@ Public Class Prepare
         ' file with a unique name.
         Dim path As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Guid.NewGuid().ToString() & ".png")
         LogoImage.Save(path, System.Drawing.Imaging.ImageFormat.Png)
+        LogoImage.Dispose()
 
         Dim vdimage As vdImageDef = New vdImageDef()
         vdimage.FileName = path
