@@ -477,7 +477,10 @@ Namespace Drawings
                 End If
                 ' Both corner tags are required. A form without either tag gets no logo, even
                 ' though the old images were already removed.
-                If bl Is Nothing OrElse tr Is Nothing Then Return
+                If bl Is Nothing OrElse tr Is Nothing Then
+                    logo.Dispose()
+                    Return
+                End If
 
                 Dim locationBox As Box = New Box(bl, tr)
                 Dim logoWidth As Double = logo.Width
@@ -499,6 +502,7 @@ Namespace Drawings
                 'add image to document
                 Dim sTemp As String = Application.Current.Folders.GetTempFilepath(".png", , True)
                 logo.Save(sTemp, System.Drawing.Imaging.ImageFormat.Png)
+                logo.Dispose()
 
                 Dim nImageDef As New vdPrimaries.vdImageDef
                 nImageDef.FileName = sTemp
