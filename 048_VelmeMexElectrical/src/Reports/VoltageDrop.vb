@@ -44,10 +44,10 @@ Namespace Reports
         End Sub
 
         Public Sub SetPinakesSelection(ByVal PinakesSelection As ExtendedList(Of Pinakas)) Implements UI.IReportWithPinakesSelection.SetPinakesSelection
-            _pinakes.Clear()
-            ' Medium-voltage panels are removed from the given list before it is copied in.
-            PinakesSelection.RemoveItems(Function(p As Elements.Pinakas) p.NodeVoltageType = NodeTypeID.MediumVoltage)
+            _pinakes = New ExtendedList(Of Pinakas)
+            ' Medium-voltage panels are removed after the selection is copied in.
             _pinakes.AddRange(PinakesSelection)
+            _pinakes.RemoveItems(Function(p As Elements.Pinakas) p.NodeVoltageType = NodeTypeID.MediumVoltage)
         End Sub
         Public Sub InitializeHeaderFooter()
             FirstPageHeader = Nothing
