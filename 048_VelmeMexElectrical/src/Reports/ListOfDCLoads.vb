@@ -33,10 +33,11 @@ Namespace Reports
     End Sub
 
     Public Sub SetPinakesSelection(PinakesSelection As ExtendedList(Of Pinakas)) Implements IReportWithPinakesSelection.SetPinakesSelection
-      _listPinakes = PinakesSelection
+      _listPinakes = New ExtendedList(Of Pinakas)
+      _listPinakes.AddRange(PinakesSelection)
       ' Iterates over a ToList snapshot, because removing from _listPinakes while enumerating it
-      ' directly would break the loop. Medium-voltage panels are removed from the caller's own
-      ' list object, not from a copy.
+      ' directly would break the loop. Medium-voltage panels are removed from this copy, not
+      ' from the caller's list.
       _listPinakes.ToList.ForEach(Sub(p)
                                     If p.NodeVoltageType = NodeTypeID.MediumVoltage Then _listPinakes.Remove(p)
                                   End Sub)
