@@ -53,7 +53,8 @@ Public Class ListOfLoadsAlt : Inherits Section
     Public Sub SetPinakesSelection(ByVal PinakesSelection As ExtendedList(Of Pinakas)) _
         Implements UI.IReportWithPinakesSelection.SetPinakesSelection
         'Post-processing selection: 
-        _listPinakes = PinakesSelection
+        _listPinakes = New ExtendedList(Of Pinakas)
+        _listPinakes.AddRange(PinakesSelection)
         ' ToList walks a copy, so removing medium-voltage panels from _listPinakes inside the
         ' lambda does not change the collection being enumerated.
         _listPinakes.ToList.ForEach(Sub(p As Pinakas)
