@@ -75,6 +75,7 @@ Public Class ListOfLoadsFedByGenerator : Inherits Documents.Section
                 Dim count As Integer = 0
                 Dim SumCircuitPower As Double = 0
                 For Each circuit As Elements.Circuit In _project.AbsorbedPower.GetCircuitsPerCriticality(Criticality)
+                    If _listPinakes IsNot Nothing AndAlso Not _listPinakes.Contains(circuit.Pinakas) Then Continue For
                     ' Numbering restarts at 1 in each criticality table.
                     count += 1
                     table.AddCell(count.ToString, Nothing, Drawing.Color.Empty, Documents.Style.HorizontalAlignments.Center, Documents.Style.VerticalAlignments.Center, 1, 1, 0.02, 0.02, 0.02, 0.02, 0.05, 0.05, 0.05, 0.05)
