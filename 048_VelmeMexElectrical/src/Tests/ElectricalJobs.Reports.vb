@@ -21,6 +21,53 @@ Namespace Tests
             Assert.AreEqual(8, report.Content.Elements.OfType(Of VelmeMex.Documents.Table).Last.Rows.Last.Cells.Count)
         End Sub
 
+        ''' <summary>
+        ''' The load lists by criticality and by source list only the circuits of the boards selected
+        ''' for the reports: with none selected, each table keeps its title, header and total rows.
+        ''' </summary>
+        <TestMethod()> Public Sub LoadListsLeaveOutUnselectedBoards()
+            Dim project As New ElectricalProject("Job selected loads", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            For Each kind In {LoadCriticality.LoadCriticalities.Essential_Loads, LoadCriticality.LoadCriticalities.Critical_Loads}
+                Dim circuit = Elements.Circuit.NewFeeder(board, project.ElectricalSettings)
+                board.MainBusbar.BusBarElements.Add(circuit)
+                circuit.Load.Criticality = project.AbsorbedPower.GetCriticalities(kind)(0)
+            Next
+            Dim doc As New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports("", Nothing))
+            Dim none As New VelmeMex.TSystem.ComponentModel.ExtendedList(Of Pinakas)
+            Dim reports As VelmeMex.Documents.Section() = {
+                New Reports.ListOfLoadsPerCriticality(doc, {LoadCriticality.LoadCriticalities.Essential_Loads}, project, none),
+                New Reports.ListOfLoadsFedByTransformer(doc, project, none),
+                New Reports.ListOfLoadsFedByGenerator(doc, project, none),
+                New Reports.ListOfLoadsFedByUPS(doc, project, none)}
+            For Each report In reports
+                CType(report, VelmeMex.Documents.IDeferredProduction).FillContent()
+                ' The first table is the section title.
+                Dim tables = report.Content.Elements.OfType(Of VelmeMex.Documents.Table).Skip(1).ToList
+                Assert.IsTrue(tables.Count > 0 AndAlso tables.All(Function(t) t.Rows.Count = 3), report.GetType.Name)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The reports that leave out medium-voltage boards leave the selection handed to every
+        ''' report as it is, also when it is the list they were made with.
+        ''' </summary>
+        <TestMethod()> Public Sub ReportsKeepTheSharedBoardSelection()
+            Dim project As New ElectricalProject("Job shared selection", ElectricalStandard.HD384, "")
+            Dim mv As New Pinakas(project.ElectricalSettings, "Incomer", Nothing, "MV1", NodeTypeID.MediumVoltage)
+            Dim selection As New VelmeMex.TSystem.ComponentModel.ExtendedList(Of Pinakas) From {mv, project.PPCNode.GetSubPinakesRecursive()(0)}
+            Dim doc As New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports("", Nothing))
+            Dim reports As UI.IReportWithPinakesSelection() = {
+                New Reports.ShortCircuit(doc, project, selection),
+                New Reports.VoltageDrop(doc, project, selection),
+                New Reports.ListOfDCLoads(doc, project, selection),
+                New Reports.ListOfLoadsAlt(doc, project, selection)}
+            For Each report In reports
+                report.SetPinakesSelection(selection)
+                Assert.AreEqual(2, selection.Count, report.GetType.Name)
+            Next
+        End Sub
+
         ''' <summary>A circuit's load names its type, as the cable report prints it.</summary>
         <TestMethod()> Public Sub LoadNamesItsType()
             Dim project As New ElectricalProject("Job load type", ElectricalStandard.HD384, "")
