@@ -128,6 +128,7 @@ Namespace Tools
                                 result.Add(New Undo.UndoableChange(symbol, "Model", nModel, symbol.Model))
                             End If
                         End If
+                        frm.Dispose()
                     ElseIf TypeOf selection(0) Is Inverter_Symbol Then
                         Dim symbol As Inverter_Symbol = selection(0)
                         Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.PVInverters, _project.PVInverters, _project)
@@ -137,6 +138,7 @@ Namespace Tools
                                 result.Add(New Undo.UndoableChange(symbol, "Model", nModel, symbol.Model))
                             End If
                         End If
+                        frm.Dispose()
                     ElseIf TypeOf selection(0) Is PVStringFloorPlan Then
                         Dim symbol As PVStringFloorPlan = selection(0)
                         Dim frm As New VelmeMex.Products.UI.frmSelectProjectProducts(VelmeMex.Products.Categories.PVModules, _project.PVModules, _project)
@@ -146,6 +148,7 @@ Namespace Tools
                                 result.Add(New Undo.UndoableChange(symbol, "Model", nModel, symbol.Model))
                             End If
                         End If
+                        frm.Dispose()
                     End If
 
                 Case "pvstrings_names"
@@ -192,33 +195,34 @@ Namespace Tools
             If TryCast(selection(0), PVArray_Symbol) Is Nothing Then Return result
 
             Dim _pv As PVArray_Symbol = selection(0)
-            Dim frmPVEdit As New frmEditPVArrayStrings(_project, _pv)
-            If frmPVEdit.ShowDialog <> DialogResult.OK Then Return result
+            Using frmPVEdit As New frmEditPVArrayStrings(_project, _pv)
+                If frmPVEdit.ShowDialog <> DialogResult.OK Then Return result
 
-            Dim changes = frmPVEdit.GetChanges
-            ' When the form reports no changes, the string list is not rebuilt either.
-            If changes.Count = 0 Then Return result
+                Dim changes = frmPVEdit.GetChanges
+                ' When the form reports no changes, the string list is not rebuilt either.
+                If changes.Count = 0 Then Return result
 
-            'Remove old ones
-            For Each r In _pv.PVStrings
-                result.Add(Undo.UndoableChange.RemoveFromList(r, _pv.PVStrings))
-            Next
+                'Remove old ones
+                For Each r In _pv.PVStrings
+                    result.Add(Undo.UndoableChange.RemoveFromList(r, _pv.PVStrings))
+                Next
 
-            'Add new ones
-            For Each pvs In frmPVEdit.GetPvStrings
+                'Add new ones
+                For Each pvs In frmPVEdit.GetPvStrings
 
 
-                ' Additions are passed wrapped in an ObjectReference, whereas removals pass the
-                ' string itself.
-                Dim objRef As New DataTypes.ObjectReference With {.Obj = pvs}
+                    ' Additions are passed wrapped in an ObjectReference, whereas removals pass the
+                    ' string itself.
+                    Dim objRef As New DataTypes.ObjectReference With {.Obj = pvs}
 
-                result.Add(Undo.UndoableChange.AddToList(objRef, _pv.PVStrings))
-            Next
+                    result.Add(Undo.UndoableChange.AddToList(objRef, _pv.PVStrings))
+                Next
 
-            ' The form's own changes come after the list rebuild in the returned order.
-            result.AddRange(changes)
+                ' The form's own changes come after the list rebuild in the returned order.
+                result.AddRange(changes)
 
-            Return result
+                Return result
+            End Using
 
         End Function
 
