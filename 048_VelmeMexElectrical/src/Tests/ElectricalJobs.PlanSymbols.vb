@@ -221,6 +221,19 @@ Namespace Tests
             Assert.IsFalse(PlanProject.Building.Elements.Contains(s))
         End Sub
 
+        ''' <summary>A selection that starts with a legend, then symbols of one board and circuit: the board and circuit are the selection's common ones (only a first symbol or cable set them, so none was found).</summary>
+        <TestMethod()> Public Sub SelectionStartingWithALegendSharesItsSymbolsBoardAndCircuit()
+            Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
+            Dim circuit = Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings)
+            Dim floor = PlanProject.Building.ActiveFloor
+            Dim selection As New List(Of Architectural.Elements.Element) From {New SymbolsLegend(SymbolsLegend.LegendType.QuantitiesPerRoom, New Point(20, 20, 0), 1, floor)}
+            For x = 1 To 2
+                selection.Add(New eSymbol(New Point(x, 1, 0), "") With {.Floor = floor, .Pinakas = board, .Circuit = circuit})
+            Next
+            Assert.AreSame(board, VelmeMex.Electrical.Tools.ElectricalTools.GetCommonPinakas(selection, Nothing))
+            Assert.AreSame(circuit, VelmeMex.Electrical.Tools.ElectricalTools.GetCommonCircuit(selection, Nothing))
+        End Sub
+
         <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
