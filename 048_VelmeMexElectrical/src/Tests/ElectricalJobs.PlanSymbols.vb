@@ -234,6 +234,15 @@ Namespace Tests
             Assert.AreSame(circuit, VelmeMex.Electrical.Tools.ElectricalTools.GetCommonCircuit(selection, Nothing))
         End Sub
 
+        ''' <summary>A socket placed on a floor without rooms is listed in the project tree (roomless symbols were gathered only inside the loop over rooms).</summary>
+        <TestMethod()> Public Sub ProjectTreeListsTheSocketOfAFloorWithoutRooms()
+            ClickToolAt("SocketsTool", New Point(6, 1, 0))
+            Dim s = PlanProject.Building.Elements.OfType(Of eSymbol).Last
+            Dim tools As New VelmeMex.Electrical.Tools.ElectricalTools(PlanProject) With {.ProjectTree = New TreeView}
+            tools.UpdateProjectTree()
+            Assert.IsTrue(tools.ProjectTree.Nodes.Find("ESYMBOL", True).Any(Function(n) n.Tag Is s))
+        End Sub
+
         <TestMethod()> Public Sub SymbolGridOffersTheCircuitsOfItsBoard()
             Dim board = PlanProject.PPCNode.GetSubPinakesRecursive()(0)
             board.MainBusbar.BusBarElements.Add(Elements.Circuit.NewFeeder(board, PlanProject.ElectricalSettings))
