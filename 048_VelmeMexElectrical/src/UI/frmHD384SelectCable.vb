@@ -512,6 +512,7 @@ Public Class frmHD384SelectCable
             _Cable.CalculateCable(True, False)
             UpdateControls()
         End If
+        f.Dispose()
     End Sub
 
     Private Sub BtnSelectPE_Click(sender As Object, e As EventArgs) Handles BtnSelectPE.Click
@@ -522,6 +523,7 @@ Public Class frmHD384SelectCable
             _Cable.CalculateCable(True, False)
             UpdateControls()
         End If
+        Form.Dispose()
     End Sub
 
     Private Sub ButtonLib_Click(sender As Object, e As EventArgs) Handles ButtonLib.Click
@@ -541,6 +543,7 @@ Public Class frmHD384SelectCable
                 End If
             Next
         End If
+        f.Dispose()
     End Sub
 End Class
 
