@@ -114,6 +114,7 @@ Partial Public Class frmIEC60364SelectCable
                 UpdateControls()
             End If
         End If
+        fSel.Dispose()
     End Sub
 
     Private Sub BtnSelectPE_Click(sender As Object, e As EventArgs) Handles BtnSelectPE.Click
@@ -124,6 +125,7 @@ Partial Public Class frmIEC60364SelectCable
             ActiveCable.CalculateCable(True)
             UpdateControls()
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub BtnHarmonicCurrent_Click(sender As Object, e As EventArgs) Handles BtnHarmonicCurrent.Click
@@ -135,6 +137,7 @@ Partial Public Class frmIEC60364SelectCable
             ActiveCable.CalculateCable(True)
             UpdateControls()
         End If
+        frm.Dispose()
     End Sub
 
 
@@ -157,6 +160,7 @@ Partial Public Class frmIEC60364SelectCable
             Next
 
         End If
+        frm.Dispose()
     End Sub
 
 
