@@ -249,15 +249,19 @@ Namespace UI
                 Case TypeOf cable.Grouping Is GroupingIEC60502_2
                     Dim sc As New frmIEC60502_2_SelectCable(cable, _ES)
                     If sc.ShowDialog = DialogResult.OK Then changes = sc.GetChanges
+                    sc.Dispose()
                 Case TypeOf cable.Grouping Is GroupingHD384
                     Dim sc As New frmHD384SelectCable(cable, _ES)
                     If sc.ShowDialog = DialogResult.OK Then changes = sc.GetChanges
+                    sc.Dispose()
                 Case TypeOf cable.Grouping Is GroupingIEC60364
                     Dim sc As New frmIEC60364SelectCable(cable, _ES)
                     If sc.ShowDialog = DialogResult.OK Then changes = sc.GetChanges
+                    sc.Dispose()
                 Case TypeOf cable.Grouping Is GroupingBS7671
                     Dim sc As New frmBS7671SelectCable(cable, _ES)
                     If sc.ShowDialog = DialogResult.OK Then changes = sc.GetChanges
+                    sc.Dispose()
             End Select
 
             If changes IsNot Nothing Then
