@@ -877,6 +877,14 @@ Namespace Tests
             Assert.AreEqual(1000.0, board.GetExtraIncomerCircuit(trafo).Materials.Single.LibMaterialDetails?.RatedValue)
         End Sub
 
+        ''' <summary>Calculate project opens with its start prompt.</summary>
+        <TestMethod()> Public Sub CalculateProjectOpensWithItsStartPrompt()
+            Dim project As New ElectricalProject("Job calculate", ElectricalStandard.HD384, "")
+            Using calculate As New UI.frmCalculateAndCheckProject(project.PPCNode, project.ElectricalSettings)
+                Assert.AreEqual("Press Start to begin", calculate.LabelCurvesInfo.Text)
+            End Using
+        End Sub
+
         ''' <summary>The default transformer of a new MV board is one row of the project's bill of quantities, with its model and 630 kVA.</summary>
         <TestMethod()> Public Sub DefaultTransformerIsInTheProjectBOQ()
             Dim board As Pinakas = Nothing
