@@ -250,8 +250,10 @@ Partial Class pnlIncomer
             Case "addmaterial" 'add selected lumpsum material to the incomer's switchgear
                 Dim ElCmd As ElementCommand
                 ' The selectable categories are limited to the voltage category of the currently
-                ' active material.
-                If Me._pnlDistribution.frmLSM.ShowDialog(Me._ES.MaterialsManufacturer, Nothing, Material.ApplicationsField.Undefined, True, False, New List(Of CategoryMultilingual) From {Me._pnlDistribution.ActiveMaterial.LibMaterial.Category.VoltageCategory}, MaterialCategory.SelectionModes.DirectlyUsedForCircuits) = _
+                ' active material, if it has a library material.
+                Dim Categories As List(Of CategoryMultilingual) = Nothing
+                If Me._pnlDistribution.ActiveMaterial IsNot Nothing AndAlso Me._pnlDistribution.ActiveMaterial.LibMaterial IsNot Nothing Then Categories = New List(Of CategoryMultilingual) From {Me._pnlDistribution.ActiveMaterial.LibMaterial.Category.VoltageCategory}
+                If Me._pnlDistribution.frmLSM.ShowDialog(Me._ES.MaterialsManufacturer, Nothing, Material.ApplicationsField.Undefined, True, False, Categories, MaterialCategory.SelectionModes.DirectlyUsedForCircuits) = _
                 Windows.Forms.DialogResult.OK Then
                     ElCmd = Me._pnlDistribution.AddMaterialCommand(Me.ActiveIncomerCircuit, New SwitchgearMaterial(Me.ActiveIncomerCircuit, Me._pnlDistribution.frmLSM.Material, Me._ES))
                     If ElCmd IsNot Nothing Then
