@@ -590,7 +590,9 @@ Namespace UI
 
                 Case "addmaterial"
                     If _pnlDistribution.ActiveMaterial IsNot Nothing Then
-                        If _pnlDistribution.frmLSM.ShowDialog(_ES.MaterialsManufacturer, Nothing, Libraries.Material.ApplicationsField.Undefined, True, False, New List(Of CategoryMultilingual) From {_pnlDistribution.ActiveMaterial.LibMaterial.Category.VoltageCategory}, Libraries.MaterialCategory.SelectionModes.DirectlyUsedForCircuits) = Windows.Forms.DialogResult.OK Then
+                        Dim Categories As List(Of CategoryMultilingual) = Nothing
+                        If _pnlDistribution.ActiveMaterial.LibMaterial IsNot Nothing Then Categories = New List(Of CategoryMultilingual) From {_pnlDistribution.ActiveMaterial.LibMaterial.Category.VoltageCategory}
+                        If _pnlDistribution.frmLSM.ShowDialog(_ES.MaterialsManufacturer, Nothing, Libraries.Material.ApplicationsField.Undefined, True, False, Categories, Libraries.MaterialCategory.SelectionModes.DirectlyUsedForCircuits) = Windows.Forms.DialogResult.OK Then
                             ' The new material joins the same element that owns the active
                             ' material. The dialog is limited to that material's voltage category.
                             Dim ParentOfMaterial As Elements.BusbarElement = _pnlDistribution.ActiveMaterial.ItemWithMaterials
