@@ -437,6 +437,7 @@ Partial Public Class pnlIncomer
         Dim d As frmCableData
         d = New frmCableData(Me.ActiveExtraCircuit.Cable, Me._ES.Standard)
         d.ShowDialog()
+        d.Dispose()
 
     End Sub
 
