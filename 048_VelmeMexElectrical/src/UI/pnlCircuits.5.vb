@@ -686,6 +686,7 @@ Namespace UI
                     If ActiveCircuit IsNot Nothing Then
                         Dim frmcab As New frmCableData(ActiveCircuit.Cable, _ES.Standard)
                         frmcab.ShowDialog()
+                        frmcab.Dispose()
                     End If
 
                 Case "cablereport"
