@@ -808,6 +808,29 @@ Namespace Tests
             Assert.IsFalse(view.BeginEdit(True))
         End Sub
 
+        ''' <summary>A new battery or inverter takes a number none has: the one after BAT10, and an inverter added after another than the last is gone.</summary>
+        <TestMethod()> Public Sub AddedBatteriesAndInvertersTakeFreeNames()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            Dim project = CType(VelmeMex.Tests.TestBed.Current.project, ElectricalProject)
+            Dim before = project.SolarPowerSources.Cast(Of Inverter).ToList
+            Try
+                dist.Action("addinverter")
+                dist.Action("addinverter")
+                Dim added = project.SolarPowerSources.Cast(Of Inverter).Except(before).ToList
+                For i As Integer = 1 To 11
+                    dist.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(added(1), dist.MyTree.Nodes)
+                    dist.Action("addbattery")
+                Next
+                CollectionAssert.AllItemsAreUnique(added(1).SubNodes.OfType(Of Battery).Select(Function(x) x.ShortName).ToList)
+                project.SolarPowerSources.Remove(added(0))
+                dist.Action("addinverter")
+                CollectionAssert.AllItemsAreUnique(project.SolarPowerSources.Select(Function(x) x.ShortName).ToList)
+            Finally
+                project.SolarPowerSources.Cast(Of Inverter).Except(before).ToList.ForEach(Sub(x) project.SolarPowerSources.Remove(x))
+            End Try
+        End Sub
+
         ''' <summary>Tab out of a board's Code box passes by the PV string's radios, which have no board to write to.</summary>
         <TestMethod()> Public Sub TabOutOfTheBoardsCodeBox()
             Dim board As Pinakas = Nothing
