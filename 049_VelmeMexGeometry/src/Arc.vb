@@ -126,19 +126,11 @@ Public Class Arc
 
 	End Function
 	Function GetProjection(p As Point) As Point
-		Dim sa = Me.StartAngle
-		Dim ea = Me.EndAngle
 		Dim ptAngle = Me.Center.GetAngle(p)
-		Dim a = ptAngle
-
-		If Me.StartAngle > Me.EndAngle Then
-			sa = Angle.NormalizeAngle(Me.StartAngle + Math.PI)
-			ea = Angle.NormalizeAngle(Me.EndAngle + Math.PI)
-			a = Angle.NormalizeAngle(ptAngle + Math.PI)
-		End If
+		Dim a = Angle.NormalizeAngle(ptAngle - Me.StartAngle)
 		' Returns the point on the circle along the ray from the centre through p, or Nothing when
 		' that direction is outside the arc.
-		If a >= sa AndAlso a <= ea Then
+		If a <= Me.NormalizedAngle Then
 			Return Me.Center.Polar(ptAngle, Me.Radius)
 		Else
 			Return Nothing
