@@ -63,7 +63,7 @@ Public Class MatrixUtil
         ' Rotar
 
         Dim dotProduct As Double = vectorOnModel.Dot(pipeAccessoryVector)
-        If dotProduct <> -1 Then
+        If Math.Round(dotProduct / (vectorOnModel.Length * pipeAccessoryVector.Length), 9) <> -1 Then
             Dim q As New Quaternion(vectorOnModel, pipeAccessoryVector)
             Dim m2 As New Matrix(q)
             m.Multiply(m2)
@@ -115,7 +115,7 @@ Public Class MatrixUtil
         m.TranslateMatrix(-1 * lineB.FromPoint.TogPoint()) ' Trasladar
 
         Dim dotProduct As Double = modelVectorA.Dot(modelVectorB)
-        If dotProduct <> -1 Then
+        If Math.Round(dotProduct / (modelVectorA.Length * modelVectorB.Length), 9) <> -1 Then
             Dim q As New Quaternion(modelVectorA, modelVectorB)
             m.Multiply(New Matrix(q))
         Else
