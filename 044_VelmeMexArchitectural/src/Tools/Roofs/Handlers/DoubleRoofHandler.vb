@@ -365,7 +365,7 @@ Namespace Tools.Roofs.Handlers
                 From s In cutPolyline.LineSegments
                 Select New With {
                     .Segment = s,
-                    .AngleDiff = Math.Abs(ridge.AngleModPi - s.AngleModPi),
+                    .AngleDiff = Math.Min(Math.Abs(ridge.AngleModPi - s.AngleModPi), Math.PI - Math.Abs(ridge.AngleModPi - s.AngleModPi)),
                     .ProjectedDistance = s.MidPoint.Distance2D(s.MidPoint.GetProjection(ridge, True))
                 }
             ).OrderBy(Function(u) u.AngleDiff).ThenByDescending(Function(u) u.ProjectedDistance).ToList()
