@@ -255,5 +255,18 @@ Namespace Tests
         Assert.IsTrue(P11.SameWith(P21))
 
     End Sub
+
+    <TestMethod()> Public Sub ParallelLinesOfEqualLength()
+        ' Two 2 m lines 1 m apart, and a line running nearly the opposite way.
+        Dim L = New Line(New Point(0, 0), New Point(2, 0))
+        Assert.AreEqual(1.0, L.Distance2d(New Line(New Point(0, 1), New Point(2, 1))), 0.000001)
+        Assert.IsTrue(L.ParallelTo(New Line(New Point(2, 1), New Point(0, 1.00001)), 0.001))
+    End Sub
+
+    <TestMethod()> Public Sub SubtractCoveringCutter()
+        ' The cutter reaches past both ends of the line, so nothing is left of it.
+        Dim L = New Line(New Point(1, 0), New Point(2, 0))
+        Assert.AreEqual(0, L.Subtract(New Point(0, 0), New Point(3, 0)).Count)
+    End Sub
 End Class
 End Namespace
