@@ -16,5 +16,11 @@ Public Class Orientations
         Assert.AreEqual(Orientation8Points.E, Coordinates.GetOrientation8Points(91))
     End Sub
 
+    <TestMethod>
+    Sub NormalizedOrientationNearFullTurn()
+        ' With north at 0, 355 lies 5 from N and 17.5 from NNE's 337.5.
+        Assert.AreEqual(Coordinates.Orientations.N, Coordinates.GetNormalizedOrientation(355, 0))
+    End Sub
+
 End Class
 End Namespace
