@@ -68,5 +68,12 @@ Public Class PointTests
         Assert.AreEqual(CInt(40), CInt(p.Length))
     End Sub
 
+    <TestMethod>
+    Sub MirrorOnBeyondAxisEnd()
+        ' The axis is taken as a whole line, so a point past the segment's end is mirrored too.
+        Dim p = New Point(5, 2).MirrorOn(New Line(Point.Zero, New Point(1, 0)))
+        Assert.IsTrue(p.Equals2D(New Point(5, -2), 0.001))
+    End Sub
+
 End Class
 End Namespace
