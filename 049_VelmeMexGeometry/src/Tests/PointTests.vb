@@ -75,5 +75,13 @@ Public Class PointTests
         Assert.IsTrue(p.Equals2D(New Point(5, -2), 0.001))
     End Sub
 
+    <TestMethod()>
+    Sub RemoveDuplicatesAcrossRounding()
+        ' The two points lie 0.0002 apart, on either side of x 2.5.
+        Dim pts As New List(Of Point) From {New Point(2.4999, 1, 0), New Point(2.5001, 1, 0)}
+        Point.RemoveDuplicates(pts)
+        Assert.AreEqual(1, pts.Count)
+    End Sub
+
 End Class
 End Namespace

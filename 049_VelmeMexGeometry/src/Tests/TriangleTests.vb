@@ -22,5 +22,14 @@ Public Class TriangleTests
 
 
 	End Sub
+
+	<TestMethodAttribute()>
+	Public Sub PerimeterLinesOfHorizontalSquare()
+		' Two triangles at z 3 make a 2 by 2 square; its perimeter is its four sides.
+		Dim a As New Point(0, 0, 3), b As New Point(2, 0, 3), c As New Point(2, 2, 3), d As New Point(0, 2, 3)
+		Dim lines = Triangle.GetPerimeterLines({New Triangle(a, b, c), New Triangle(a, c, d)}, 0)
+		Assert.AreEqual(4, lines.Count)
+		Assert.AreEqual(8.0, lines.Sum(Function(l) l.Length3D), 0.000001)
+	End Sub
 End Class
 End Namespace
