@@ -536,22 +536,22 @@ Partial Public Class pnlLibSwitchgearMaterials
         If _ActiveCategory Is Nothing Then Exit Sub
 
         Using ue As New UrlEditor(Application.Current.Language, _UrlList.ActiveURL)
-        If ue.ShowDialog = DialogResult.OK Then
-            Dim cmd As Command = Nothing
-            Dim ucList As New List(Of UndoableChange)
-            ' The arguments go in as t.A, t.C, t.B, not in Triple order. Keep this order matched
-            ' to the UndoableChange constructor, or the old and new values are stored swapped.
-            For Each t As Triple(Of String, Object, Object) In ue.GetPropertyValueChanges
-                ucList.Add(New UndoableChange(_UrlList.ActiveURL, t.A,
-                                              t.C,
-                                              t.B))
-            Next
-            cmd = New Command(ucList, "", AddressOf LoadTreeAndSelect, _ActiveCategory)
+            If ue.ShowDialog = DialogResult.OK Then
+                Dim cmd As Command = Nothing
+                Dim ucList As New List(Of UndoableChange)
+                ' The arguments go in as t.A, t.C, t.B, not in Triple order. Keep this order matched
+                ' to the UndoableChange constructor, or the old and new values are stored swapped.
+                For Each t As Triple(Of String, Object, Object) In ue.GetPropertyValueChanges
+                    ucList.Add(New UndoableChange(_UrlList.ActiveURL, t.A,
+                                                  t.C,
+                                                  t.B))
+                Next
+                cmd = New Command(ucList, "", AddressOf LoadTreeAndSelect, _ActiveCategory)
 
-            ' The URL list is refreshed before DataChanged is raised.
-            _UrlList.UpdateSourceData()
-            RaiseEvent DataChanged(cmd, Me)
-        End If
+                ' The URL list is refreshed before DataChanged is raised.
+                _UrlList.UpdateSourceData()
+                RaiseEvent DataChanged(cmd, Me)
+            End If
         End Using
     End Sub
 
