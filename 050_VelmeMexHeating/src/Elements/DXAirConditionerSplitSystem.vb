@@ -563,7 +563,7 @@ Namespace Elements
                 '2. add the element boundingbox
             ElseIf (Me.IndoorBoundingBox.IsPointInside(mouseDownPoint)) Then
                 res.Add(Me.IndoorBoundingBox.ToPolyline.ToVdPolyline(Document, color))
-            ElseIf (Me.LegendBoundingBox.IsPointInside(mouseDownPoint)) Then
+            ElseIf (Me.IsLegendVisible AndAlso Me.LegendBoundingBox.IsPointInside(mouseDownPoint)) Then
                 res.Add(Me.LegendBoundingBox.ToPolyline.ToVdPolyline(Document, color))
             Else
                 ' Any other point, even one outside every box, falls back to the outdoor unit
