@@ -403,6 +403,22 @@ Public Class CoolingLoadPanel
     End Sub
 
     <TestMethod>
+    Public Sub ZonePsychrometry_OutdoorAirOfThePeakHour()
+        ' By default the zone's outdoor air is read from the weather file at the zone's peak, whose
+        ' hour counts from 1, as the design day's hours do.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        Dim flat = prjh.Flats.Single
+        Dim peak = prjh.Location.ToAirOfMonth(flat.MonthSpace).HourlyValues.Single(Function(h) h.Hour = flat.HourSpace)
+        Assert.AreEqual(VelmeMex.Heating.CoolingSettings.OAConditionSource.FromWeatherFileAtPeakTime, flat.PsychrometryData.OADataSource)
+        Assert.AreEqual(peak.DryBulbTemp, flat.PsychrometryData.OADBulbCoolingFromLibrary, $"month {flat.MonthSpace}, hour {flat.HourSpace}")
+        Assert.AreEqual(peak.RelativeHumidity, flat.PsychrometryData.OARHCoolingFromLibrary)
+    End Sub
+
+    <TestMethod>
     Public Sub ZoneHeatGainsAndCoolingLoads_SumOfItsRooms()
         ' The zone's 24-hour node shows the zone's table, each hour the sum of its two rooms.
         ClickRoomTool()
