@@ -590,6 +590,21 @@ Imports VectorDraw.Professional.vdObjects
         Assert.IsTrue(Architectural.Tests.Abbreviations.bld.GetPipes.Any(Function(p) p.ToElement Is manifold OrElse p.FromElement Is manifold))
     End Sub
 
+    <TestMethod()> Public Sub HeatPumpSupplyingAManifold_NoPipeFlowError()
+        TestInitialize()
+
+        ' A heat pump joined to a manifold by a double pipe: its supply pipe leaves it and its
+        ' return pipe ends at it, which is the right flow.
+        Dim hp = Abbreviations.AddHeatPumpMono(New Point(-3, 0))
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(hp.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).First)
+        Architectural.Tests.Abbreviations.Click(manifold.GetConnectionPoints(ConnectionPoint.Status.Unconnected, ConnectionPoint.Pairing.Paired).First)
+
+        Assert.IsTrue(hp.GetOutgoingPipes.Any AndAlso hp.GetIncomingPipes.Any, "supply and return pipe")
+        Assert.AreEqual(0, hp.ElementErrors.Count, String.Join(", ", hp.ElementErrors.Select(Function(e) e.ToString)))
+    End Sub
+
     <TestMethod()> Public Sub UmbrellaRadiatorNetworkWith4Radiators()
         TestInitialize()
 
