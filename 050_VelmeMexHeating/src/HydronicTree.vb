@@ -227,10 +227,10 @@ Public Class HydronicTree
 		For Each subNode As TreeNode(Of NodeData) In orderedNodes
 			If subNode.Payload.IsStopEndDrawn(Settings.ShowFittingTypeStopEnd) Then
 				Dim indexOfSubNode As Integer = orderedNodes.IndexOf(subNode)
-				' Siblings are laid out left to right. The offset grows by the previous
+				' Siblings are laid out left to right. The offset grows by the previous drawn
 				' sibling's width plus Dx_Between, so a child's position depends on every
 				' earlier sibling having been drawn first.
-				xOffset += If(indexOfSubNode > 0, orderedNodes(indexOfSubNode - 1).Payload.BoundingBox.Width + Dx_Between, 0.0)
+				xOffset += If(subNodes.Count > 0, subNodes(subNodes.Count - 1).Payload.BoundingBox.Width + Dx_Between, 0.0)
 				' Each circulator pump on the parent route pushes the child down one extra row
 				' so the pump symbols fit above it. The parent route must be a non-null
 				' Heating.Elements.PipeRoute or this call throws.
