@@ -19,19 +19,25 @@ Public Class IFCImporter
         ' The saved heating project is stored as one text property of the project's property
         ' group, found by exact group and property name.
         Dim properties_group = document.Project.PropertiesGroup.FindName("VelmeMex project properties")
-        Dim serialized_project = properties_group.Properties.FindName("VelmeMex heating settings").PropValue.ToString()
+        If properties_group Is Nothing Then Return Nothing
+        Dim settings_property = properties_group.Properties.FindName("VelmeMex heating settings")
+        If settings_property Is Nothing Then Return Nothing
+        Dim serialized_project = settings_property.PropValue.ToString()
 
         Dim str = Compression.DecompressFromBase64(serialized_project)
         Dim tmp_file = IO.Path.GetTempFileName()
         ' UTF-8 with a byte-order mark, so the temporary XML file declares its encoding to the
         ' deserializer that reads it back.
         Dim encoding = New Text.UTF8Encoding(True)
-        IO.File.WriteAllText(tmp_file, str, encoding)
+        Try
+            IO.File.WriteAllText(tmp_file, str, encoding)
 
-        Dim des As New Serialization.XMLDeserializer(Nothing, True)
-        Dim heating_project = CType(des.Deserialize(tmp_file, Nothing), HeatingProject)
-        IO.File.Delete(tmp_file)
-        Return heating_project
+            Dim des As New Serialization.XMLDeserializer(Nothing, True)
+            Dim heating_project = CType(des.Deserialize(tmp_file, Nothing), HeatingProject)
+            Return heating_project
+        Finally
+            IO.File.Delete(tmp_file)
+        End Try
     End Function
 
 End Class
