@@ -77,14 +77,13 @@ Public Class FloorHeatingCover
                 Case "turkish" : Return NameTurkish
                 ' Any language not listed falls back to the English name.
                 Case Else
-                    MsgBox(VelmeMex.Applications.Application.Current.Language)
+                    System.Diagnostics.Debug.WriteLine(VelmeMex.Applications.Application.Current.Language)
                     Return NameEnglish
             End Select
         End Get
         Set(value As String)
-            ' Writes only the slot of the current language. There is no Case Else, so for a
-            ' language not listed the value is stored nowhere, while the getter then returns
-            ' NameEnglish.
+            ' Writes only the slot of the current language. A language not listed writes
+            ' NameEnglish, the same slot the getter then returns.
             Select Case VelmeMex.Applications.Application.Current.Language.ToLowerInvariant
                 Case "greek" : NameGreek = value
                 Case "english" : NameEnglish = value
@@ -107,6 +106,7 @@ Public Class FloorHeatingCover
                 Case "spanish" : NameSpanish = value
                 Case "swedish" : NameSwedish = value
                 Case "turkish" : NameTurkish = value
+                Case Else : NameEnglish = value
             End Select
         End Set
     End Property
