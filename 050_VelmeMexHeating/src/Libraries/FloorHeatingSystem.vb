@@ -95,7 +95,7 @@ Namespace Libraries
                     Case "swedish" : Return NameSwedish
                     Case "turkish" : Return NameTurkish
                     Case Else
-                        MsgBox(Application.Current.Language)
+                        System.Diagnostics.Debug.WriteLine(Application.Current.Language)
                         Return NameEnglish
                 End Select
             End Get
@@ -1124,7 +1124,7 @@ Namespace Libraries
                 ElseIf x1 > 0.04 And x1 <= 0.05 Then
                     VALeft = 0.04 : VARight = 0.05 : LamdaLeft = 1.093 : LamdaRight = 1.091
                 ElseIf x1 > 0.05 And x1 <= 0.06 Then
-                    VALeft = 0.05 : VARight = 0.06 : LamdaLeft = 1.097 : LamdaRight = 1.093
+                    VALeft = 0.05 : VARight = 0.06 : LamdaLeft = 1.091 : LamdaRight = 1.088
                 ElseIf x1 > 0.06 And x1 <= 0.08 Then
                     VALeft = 0.06 : VARight = 0.08 : LamdaLeft = 1.088 : LamdaRight = 1.082
                 ElseIf x1 > 0.08 And x1 <= 0.1 Then
