@@ -207,10 +207,18 @@ Namespace Libraries.UI
 
         End Sub
 
+        Private Shared _arrowCursor As Cursor
+
         Private Sub pnlFloorHeatingSystem_Load(sender As Object, e As EventArgs) Handles Me.Load
 
             'set mouse pointer
-            vd.SetCustomMousePointer(New Cursor(Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon()))
+            ' The arrow cursor is made on the first load and shared by every panel.
+            If _arrowCursor Is Nothing Then
+                Using arrow As Bitmap = Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap
+                    _arrowCursor = New Cursor(arrow.GetHicon())
+                End Using
+            End If
+            vd.SetCustomMousePointer(_arrowCursor)
 
         End Sub
 
@@ -377,7 +385,9 @@ Namespace Libraries.UI
 
             If frm.ShowDialog() = DialogResult.OK Then
                 Dim changes As New List(Of Undo.UndoableChange)
+                Dim added As Integer = 0
                 For Each fs As FloorHeatingSystem In _pnlLibFSystems.SelectedSystems
+                    added += 1
                     ' The library system is copied, so later edits in the project do not touch the
                     ' library object.
                     Dim newSystem As FloorHeatingSystem = Reflection.CopyUtil.GetCopy(Of FloorHeatingSystem)(fs)
@@ -389,7 +399,7 @@ Namespace Libraries.UI
 
                 ' An empty selection records no command.
                 If changes.Count > 0 Then
-                    cmd = New Undo.Command(changes, Strings("Msg_AddedSystems", changes.Count.ToString), AddressOf ReloadSystemNodes, True)
+                    cmd = New Undo.Command(changes, Strings("Msg_AddedSystems", added.ToString), AddressOf ReloadSystemNodes, True)
                     cmd.Execute(False)
                     RaiseEvent DataChanged(cmd, Me)
                     ' True also reloads the pipe table nodes, since a tube model may have been
