@@ -197,7 +197,9 @@ Public Class pnlLibFloorHeatingSystems
                 .Images.Add("Cover", Imaging.Utils.GetImage("Common\epistrosi.png"))
             End With
             MyTree.Nodes.Clear()
+            Dim oldIcons As ImageList = MyTree.ImageList
             MyTree.ImageList = myIcons
+            If oldIcons IsNot Nothing AndAlso oldIcons IsNot myIcons Then oldIcons.Dispose()
 
             Dim myUserNode = MyTree.Nodes.Add("R:" & CInt(LibUser.Type), Strings("MyTree_User"), "Folder", "Folder")
             myUserNode.Tag = LibUser
@@ -360,6 +362,8 @@ Public Class pnlLibFloorHeatingSystems
         Dim changes As New List(Of Undo.UndoableChange)
         Dim newCat As New Models.Category(0, Strings("Tool_NewFSystemCat"), "", "")
         Dim node As Models.Category = GetNodeCategory(MyTree.SelectedNode)
+        Dim folderNode As TreeNode = MyTree.SelectedNode
+        If TypeOf folderNode.Tag Is FloorHeatingSystem Then folderNode = folderNode.Parent
         If node Is Nothing Then
             newCat.ID = _lib.Categories.Count + 1
             changes.Add(Undo.UndoableChange.AddToList(newCat, _lib.Categories, Nothing, "", -1))
@@ -369,16 +373,16 @@ Public Class pnlLibFloorHeatingSystems
         End If
 
         If changes.Count > 0 Then
-            ' The command carries LoadMyTree and the selected node, so undo rebuilds that folder.
+            ' The command carries LoadMyTree and the folder node, so undo rebuilds that folder.
             ' On the first execution the node is added by hand below instead.
-            Dim cmd As New Undo.Command(changes, "", AddressOf LoadMyTree, MyTree.SelectedNode)
+            Dim cmd As New Undo.Command(changes, "", AddressOf LoadMyTree, folderNode)
             cmd.Execute(False)
             RaiseEvent DataChanged(cmd, Me)
 
             Dim icon As String = "Folder"
             If _lib.Type = LibraryType.VelmeMex Then icon = "FolderLocked"
 
-            Dim newNode As TreeNode = MyTree.SelectedNode.Nodes.Add(newCat.guid.ToString, newCat.Name, icon, icon)
+            Dim newNode As TreeNode = folderNode.Nodes.Add(newCat.guid.ToString, newCat.Name, icon, icon)
             newNode.Tag = newCat
 
             MyTree.SelectedNode = newNode
