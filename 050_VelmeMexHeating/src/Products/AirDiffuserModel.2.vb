@@ -511,8 +511,9 @@ Namespace Products
 
                 Dim PlenumZCenter As Double = STOMIO_H + DUMPER_H + plenumHeight
 
+                Dim indexOfConnection As Integer = 0
                 For Each connection As ModelConnection In Me.Connections
-                    Dim indexOfConnection As Integer = 1
+                    indexOfConnection += 1
                     ' A rectangular plenum uses its length and depth. A round plenum uses its
                     ' diameter for both extents.
                     Dim l As Double = If(AirDiffuserTable.PlenumShape = ShapeGeometry.Rectangular, PLENUM_L / 1000, PLENUM_Diam / 1000)
@@ -536,8 +537,9 @@ Namespace Products
                 Dim direction As ModelConnection.Directions = Directions.Outgoing
                 Dim fluidType As PipeRunningFluid = PipeRunningFluid.VENTILATION_Supply_Air
 
+                Dim indexOfConnection As Integer = 0
                 For Each connection As ModelConnection In Me.Connections
-                    Dim indexOfConnection As Integer = 1
+                    indexOfConnection += 1
                     ' Disk valve ports are placed on the face itself, using the face diameter for
                     ' both extents and the face height. The plenum and damper sizes are not used.
                     Dim oLine As Line = connection.GetVectorOnSurface(Center, 0, STOMIO_Diam / 1000, STOMIO_Diam / 1000, STOMIO_H / 1000, direction)
@@ -709,7 +711,7 @@ Namespace Products
                     Dim oMatrix As VectorDraw.Geometry.Matrix = New VectorDraw.Geometry.Matrix
                     ' The round plenum cylinder starts on top of the face and damper.
                     oMatrix.TranslateMatrix(0, 0, (_STOMIO_H + _DUMPER_H) / 1000)
-                    lst3D.Add(CommonSketches.GetCylinderPolyface(doc, PLENUM_Diam / 1000, _PLENUM_H / 1000, FacetResolution, True, penColor, oMatrix))
+                    lst3D.Add(CommonSketches.GetCylinderPolyface(doc, PLENUM_Diam / 1000, _PLENUM_H / 1000, FacetResolution, True, PlenumBoxColor, oMatrix))
                 End If
 
                 ' Linear models need the diffuser instance for spigot layout. Without it they draw
