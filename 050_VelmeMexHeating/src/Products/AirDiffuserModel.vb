@@ -394,6 +394,10 @@ Namespace Products
             MyBase.New(Categories.Cat_AirDiffusers, type, New Units())
         End Sub
 
+        Private Sub New(type As VelmeMex.Libraries.LibraryType, units As Units)
+            MyBase.New(Categories.Cat_AirDiffusers, type, units)
+        End Sub
+
         ''' <summary>
         ''' Builds the library for the given type, points it at the category's file inside that
         ''' type's folder, and opens it. For type 9999 it first creates the file if the file is
@@ -401,7 +405,7 @@ Namespace Products
         ''' </summary>
         Public Shared Function GetLibrary(type As VelmeMex.Libraries.LibraryType, units As Units) As AirDiffusersLibrary
 
-            Dim res As New AirDiffusersLibrary(type)
+            Dim res As New AirDiffusersLibrary(type, units)
 
             Dim fn As String = Manager.Instance.GetLibraryFilename(Categories.Cat_AirDiffusers)
             ' The file name comes from the manager for the category, and the folder depends on the
