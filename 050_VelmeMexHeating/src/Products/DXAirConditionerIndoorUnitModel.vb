@@ -198,7 +198,7 @@ Namespace Products
                 _IU_SoundPowerLevel.Value = value
             End Set
         End Property
-        Private ReadOnly _IU_SoundPressureLevel As New DataTypes.TDoubleU(0.0, 9001, "Lw", "N0")
+        Private ReadOnly _IU_SoundPressureLevel As New DataTypes.TDoubleU(0.0, 9001, "Lp", "N0")
         Public Property IU_SoundPressureLevel As Double
             Get
                 Return _IU_SoundPressureLevel.Value
