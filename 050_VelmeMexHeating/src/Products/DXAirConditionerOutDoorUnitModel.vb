@@ -58,7 +58,7 @@ Namespace Products
         Private ReadOnly _OU_Depth As New TDoubleU(400.0, 2001, "D", "N1")
         Private ReadOnly _OU_KG As New TDoubleU(0, 1101, "Wt1", "N2")
         Private ReadOnly _OU_SoundPowerLevel As New TDoubleU(0, 9001, "Lw", "N0")
-        Private ReadOnly _OU_SoundPressureLevel As New TDoubleU(0, 9001, "Lw", "N0")
+        Private ReadOnly _OU_SoundPressureLevel As New TDoubleU(0, 9001, "Lp", "N0")
         Private ReadOnly _PHASES As New TInteger(1, "", "") ' 1 or 3 phases
         Private ReadOnly _VOLTAGE As New TDoubleU(230.0, 4001, "U", "N0")
         Private ReadOnly _FREQUENCY As New TDoubleU(50, 3901, "f", "N0")
