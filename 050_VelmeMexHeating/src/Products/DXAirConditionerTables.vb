@@ -392,9 +392,11 @@ Namespace Products
 
                 Dim lstGridGroupOutUnitProperties As New List(Of Triple(Of String, String(), Color))
                 lstGridGroupOutUnitProperties.Add(New Triple(Of String, String(), Color)("GridGroupCoolingCapacity2", New String() {"QC"}, clrs("GridGroupCoolingCapacity")))
-                ' Here the heating group is always added after the cooling group, whatever
-                ' Operation holds. The outdoor and split tables add it only for HeatingAndCooling.
-                lstGridGroupOutUnitProperties.Add(New Triple(Of String, String(), Color)("GridGroupHeatingCapacity2", New String() {"QH", "COP", "SCOP", "EnergyLabel_Heating", "AnnualConsumption_Heating"}, clrs("GridGroupHeatingCapacity")))
+                ' Here the heating group follows the cooling group. As in the outdoor and split
+                ' tables, it is added only for HeatingAndCooling.
+                If (Operation = HeatPumpOperations.HeatingAndCooling) Then
+                    lstGridGroupOutUnitProperties.Add(New Triple(Of String, String(), Color)("GridGroupHeatingCapacity2", New String() {"QH"}, clrs("GridGroupHeatingCapacity")))
+                End If
                 lstGridGroupOutUnitProperties.Add(New Triple(Of String, String(), Color)("GridGroupInUnitDimensions", New String() {"IU_Length", "IU_Height", "IU_Depth", "IU_KG", "IU_SoundPowerLevel", "IU_SoundPressureLevel"}, clrs("GridGroupDimensions")))
                 lstGridGroupOutUnitProperties.Add(New Triple(Of String, String(), Color)("GridGroupRefrigerantPipe", New String() {"IU_LiquidPort1.DNViewValue", "IU_GasPort2.DNViewValue"}, Color.LightYellow))
                 ' The indoor connection-point group reuses the heating-capacity colour.
