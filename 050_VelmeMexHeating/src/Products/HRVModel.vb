@@ -280,7 +280,7 @@ Public Class HRVModel
 			Dim MyLine As Line = Port3.GetVectorOnSurface(Center, 0, (Length / 1000), (Depth / 1000), (Height / 1000), ModelConnection.Directions.DirectionX)
 
 			'--- CONNECTION SPIGOT ---'
-			Return New ConnectionPort(MyLine, Port3, ModelConnection.Directions.DirectionX, ConnectionPort.ConnectionTypes.Spigot, PipeRunningFluid.OutDoor_Air, Color.Green, $"{Name}-SAOutlet")
+			Return New ConnectionPort(MyLine, Port3, ModelConnection.Directions.DirectionX, ConnectionPort.ConnectionTypes.Spigot, PipeRunningFluid.OutDoor_Air, Color.Green, $"{Name}-OAInlet")
 		End Get
 	End Property
 	Property Port4 As ModelConnection 'Exhaust air outlet 
@@ -297,7 +297,7 @@ Public Class HRVModel
 			Dim MyLine As Line = Port4.GetVectorOnSurface(Center, 0, (Length / 1000), (Depth / 1000), (Height / 1000), ModelConnection.Directions.DirectionY)
 
 			'--- CONNECTION SPIGOT ---'
-			Return New ConnectionPort(MyLine, Port4, ModelConnection.Directions.DirectionY, ConnectionPort.ConnectionTypes.Spigot, PipeRunningFluid.Exhaust_Air, Color.Yellow, $"{Name}-SAOutlet")
+			Return New ConnectionPort(MyLine, Port4, ModelConnection.Directions.DirectionY, ConnectionPort.ConnectionTypes.Spigot, PipeRunningFluid.Exhaust_Air, Color.Yellow, $"{Name}-EAOutlet")
 		End Get
 	End Property
 
@@ -317,7 +317,7 @@ Public Class HRVModel
 
 		'--- DRAW RECTANGLE ---'
 		models2d.Add(New Geometry.Rectangle(l, d, Center, 0).ToVdPolyline(document,
-									  Color.Black,
+									  PenColor,
 									  VdConstLineWeight.LW_0,
 									  FillColor))
 
