@@ -131,7 +131,6 @@ Public Class HeatBoilerTable
             L.Add(New Triple(Of String, String(), Color)("GridGroupFlueGas", {"FLUE_GAS_FLOW_RATE", "FLUE_GAS_TEMPERATURE", "FLUE_GAS_PRESSURE"}, Color.Yellow))
 
             L.Add(New Triple(Of String, String(), Color)("GridGroupDimensions", {"Height", "Length", "Depth", "kg", "WATER_LT", "Dp"}, Color.AntiqueWhite))
-            L.Add(New Triple(Of String, String(), Color)("GridGroupDimensions", {"Height", "Length", "Depth", "kg", "WATER_LT", "Dp"}, Color.AntiqueWhite))
             ' Port roles are Port1 heating return, Port2 heating flow, Port4 flue gas outlet and
             ' Port3 drain. Port4 comes before Port3 here and in ModelVisibleProperties.
             L.Add(New Triple(Of String, String(), Color)("GridGroupHeatingReturn", {"Port1.Side", "Port1.X", "Port1.Y", "Port1.Z", "Port1.DNViewUnits", "Port1.DNViewValue", "Port1.ThreadType"}, Color.PaleTurquoise))
