@@ -763,7 +763,7 @@ Public Class RadiatorModel
         ' about 0.213 and 0.547.
         Select Case _Height
             Case 0 To 0.7
-                Dim _pStartCEN As Point = mcenter.Polar(-Math.PI / 2, 0.027)
+                Dim _pStartCEN As Point = mcenter.Polar(-Math.PI / 2, 0.015)
                 _pStartCEN.Z += ((_Height / 2) - 0.02 * 6)
                 For i As Integer = 1 To 6
                     figureList.AddRange(CommonSketches.GetHorizontalCylinderFigures(doc, 0.022, _Length, _pStartCEN, pColor, Nothing, 10))
