@@ -279,10 +279,10 @@ Namespace Products.Reports
                 .Cell_ActiveHorizontalAlignment = Style.HorizontalAlignments.center
                 .Cell_ActiveBackColor = Document.ReportTableHeaderColor
                 .AddCell(_Strings.LocalizedString("OutdoorUnit"), _Doc.GetStyle("HeaderExtraSmall"),, , , 12)
+                .AddCell(_Strings.LocalizedString("No"),,,,,, 4)
+                .AddCell(_Strings.LocalizedString("Model"),,,,,, 4)
                 .AddCell(_Strings.LocalizedString("Dimensions"),,,, , 6)
                 .AddCell(_Strings.LocalizedString("ElectricalData"),,,, , 4)
-                .AddCell(_Strings.LocalizedString("No"),,,,,, 3)
-                .AddCell(_Strings.LocalizedString("Model"),,,,,, 3)
                 .AddCells({_Strings.LocalizedString("Width"), _Strings.LocalizedString("Height"), _Strings.LocalizedString("Depth"), _Strings.LocalizedString("NetWeight")})
                 .AddCell("Στάθμη ηχητικής ισχύος",,,,,, 2)
                 .AddCell("Στάθμη ηχητικής πίεσης",,,,,, 2)
