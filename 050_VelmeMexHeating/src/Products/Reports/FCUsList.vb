@@ -526,9 +526,9 @@ Public Class FCUsList
             .AddCell(_Strings.LocalizedString("SpeedMEDIUM"), , Nothing, , , 3)
             .AddCell(_Strings.LocalizedString("SpeedHIGH"), , Nothing, , , 3)
 
-            .AddCells(New String() {"Θερμική Ισχύς", _Strings.LocalizedString("WaterFlow"), _Strings.LocalizedString("PressureDrop"),
-                                    "Θερμική Ισχύς", _Strings.LocalizedString("WaterFlow"), _Strings.LocalizedString("PressureDrop"),
-                                    "Θερμική Ισχύς", _Strings.LocalizedString("WaterFlow"), _Strings.LocalizedString("PressureDrop")})
+            .AddCells(New String() {_Strings.LocalizedString("HeatingCapacity"), _Strings.LocalizedString("WaterFlow"), _Strings.LocalizedString("PressureDrop"),
+                                    _Strings.LocalizedString("HeatingCapacity"), _Strings.LocalizedString("WaterFlow"), _Strings.LocalizedString("PressureDrop"),
+                                    _Strings.LocalizedString("HeatingCapacity"), _Strings.LocalizedString("WaterFlow"), _Strings.LocalizedString("PressureDrop")})
             .AddCells(New String() {"P<sub>nH</sub>", "G<sub>wn</sub>", "Δp<sub>n</sub>", "P<sub>nH</sub>", "G<sub>wn</sub>", "Δp<sub>n</sub>", "P<sub>nH</sub>", "G<sub>wn</sub>", "Δp<sub>n</sub>"})
             .AddCells(New String() {_unitP, _unitQw, _unitPDw, _unitP, _unitQw, _unitPDw, _unitP, _unitQw, _unitPDw})
 
