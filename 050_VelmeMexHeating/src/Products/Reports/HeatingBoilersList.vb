@@ -172,7 +172,7 @@ Public Class HeatingBoilersList
                 .AddCells({"",
                            "",
                            UnitTexts("Qmin"),
-                           UnitTexts("Qmin"),
+                           UnitTexts("Qmax"),
                            UnitTexts("Height"),
                            UnitTexts("Length"),
                            UnitTexts("Depth"),
