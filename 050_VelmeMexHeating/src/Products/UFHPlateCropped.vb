@@ -87,6 +87,10 @@ Namespace Products
             Me._EntryPoints.Clear()
             Me._Junctions.Clear()
 
+            ' Each model path has its ends tested once, whatever number of areas keep some of it.
+            Dim firstEndTested As New System.Collections.Generic.HashSet(Of Object)
+            Dim lastEndTested As New System.Collections.Generic.HashSet(Of Object)
+
             For Each cropArea In Me._Areas
 
                 For Each path In Me.OriginalModel.Paths
@@ -108,6 +112,12 @@ Namespace Products
                         Else
                             'Else check intersection "segment + cropPolyline"
                             If srect.Vertexes.Count > 1 Then
+                                ' The segment back to the previous vertex is checked too, so a path
+                                ' leaving the area part way along still ends on its border.
+                                If sign = 1 AndAlso j > 0 Then
+                                    Dim prevPoints As List(Of Geometry.Point) = cropArea.IntersectionPoints(New Geometry.Line(New Geometry.Vertex(srect.Vertexes.Item(j - 1)), New Geometry.Vertex(v1), ""))
+                                    If prevPoints.Count > 0 Then cleanP.VertexesEditable.Add(New Geometry.Vertex(DirectCast(v1, Geometry.Point).GetClosest(prevPoints), 0.0))
+                                End If
                                 'definimos una linea imaginaria entre el vertice y el adyacente 
                                 Dim v2 As Geometry.Vertex = srect.Vertexes.Item(j + sign)
                                 Dim sline As New Geometry.Line(New Geometry.Vertex(v1), New Geometry.Vertex(v2), "")
@@ -128,14 +138,14 @@ Namespace Products
                     ' loop order.
                     Me._Paths.Add(cleanP)
 
-                    If cleanP.VertexesEditable.Count > 0 Then
+                    If cleanP.VertexesEditable.Count > 0 AndAlso firstEndTested.Add(path) Then
                         ' Entry points come from the ends of the uncut straight-segment path, and
                         ' only count if that end lies on the merged outline (tolerance 0.0001).
                         If Me._CropPolyline.IsPointOnPolyline(srect.VertexesEditable.FirstItem, 0.0001) Then Me._EntryPoints.Add(New Geometry.Point(srect.VertexesEditable.FirstItem))
                     End If
                     ' A path needs at least two kept vertices before its last end is tested, so a
                     ' path cut down to one point gives at most one entry point.
-                    If cleanP.VertexesEditable.Count > 1 Then
+                    If cleanP.VertexesEditable.Count > 1 AndAlso lastEndTested.Add(path) Then
                         If Me._CropPolyline.IsPointOnPolyline(srect.VertexesEditable.LastItem, 0.0001) Then Me._EntryPoints.Add(New Geometry.Point(srect.VertexesEditable.LastItem))
                     End If
 
