@@ -249,7 +249,7 @@ Public Class UFHPlateModel
                     For Each TrackSplited As Polyline In Section_02
                         If TrackSplited Is Nothing Then Continue For
 
-                        Dim FirstSeg As Line = TrackToBoundary.LastSegment
+                        Dim FirstSeg As Line = Section_01.LastSegment
                         Dim SecondSeg As Line = TrackSplited.FirstSegment
                         Dim LineBetweenTheSegments As New Line(FirstSeg.FromPoint, SecondSeg.ToPoint)
 
@@ -279,7 +279,8 @@ Public Class UFHPlateModel
     ''' </summary>	
     Public Sub UpdateGeometry()
         ' Results are built in local lists and copied into the public buffers only at the end, so
-        ' an exception part-way leaves the previous results in place.
+        ' an exception part-way leaves the previous results in place. In Manifold mode the
+        ' junctions are copied earlier, before the exit routes are traced.
         Dim AuxSegmentedPaths As New List(Of Polyline)
         Dim AuxSTXConnectors As New List(Of Point)
         Dim AuxJunctions As New List(Of Point)
@@ -369,8 +370,10 @@ Public Class UFHPlateModel
 
         'Reached points
         If Me.Positioning = Positionings.Manifold Then
-            ' CalculatePathsToExit reads Me.Paths and Me.Junctions. At this point Me.Junctions
-            ' still holds the values from before this call, because it is refreshed below.
+            ' CalculatePathsToExit reads Me.Paths and Me.Junctions, so Me.Junctions is refreshed
+            ' here with the junctions found in this call.
+            Me.Junctions.Clear()
+            Me.Junctions.AddRange(AuxJunctions)
             For Each punto As Point In AuxSTXConnectors
                 AuxEntryPointPosiblePaths.AddRange(Me.CalculatePathsToExit(punto))
             Next
