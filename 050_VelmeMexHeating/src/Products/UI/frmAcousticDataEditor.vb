@@ -185,6 +185,7 @@ Public Class frmAcousticDataEditor
         ' The old value is read from the node text. For example, "35 db(A)" gives 35.
         Dim OldValue As Integer = Integer.Parse(Tree.SelectedNode.Text.Split().First())
         _changes.Add(New UndoableChange(curve, "Db_Value", value, OldValue, Nothing, ""))
+        curve.Db_Value = value
         Tree.SelectedNode.Text = value.ToString() & " db(A)"
         Tree.Select()
         pnlAirdiffuserIsoAcousticData.Title = GetIsoAcousticDataPanelTitle(Tree.SelectedNode)
@@ -215,12 +216,12 @@ Public Class frmAcousticDataEditor
             .Dpt = value.First().Y}
         Dim lastRow As New VelmeMex.Heating.Products.Util.AirDiffuserTechnicalDataRow() With {.Q = value.Last().X,
             .Dpt = value.Last().Y}
-        Dim newTechnicalData As List(Of VelmeMex.Heating.Products.Util.AirDiffuserTechnicalDataRow) _
-            = {firstRow, lastRow}.ToList()
+        Dim newTechnicalData As New VelmeMex.DataTypes.TList(Of VelmeMex.Heating.Products.Util.AirDiffuserTechnicalDataRow)({firstRow, lastRow})
         ' These two rows replace the first two technical rows and the rest are kept. For example,
         ' old rows r1..r4 become first, last, r3, r4.
         newTechnicalData.AddRange(model.TechnicalData.Skip(2))
         _changes.Add(New UndoableChange(model, "TechnicalData", newTechnicalData, model.TechnicalData, Nothing, ""))
+        model.TechnicalData = newTechnicalData
     End Sub
 
     Public Function GetUndoableCommand() As Command
