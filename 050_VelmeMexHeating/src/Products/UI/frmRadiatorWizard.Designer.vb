@@ -927,6 +927,7 @@ Partial Class frmRadiatorWizard
         '
         'NumericPort6y
         '
+        Me.NumericPort6y.DecimalPlaces = 1
         Me.NumericPort6y.Location = New System.Drawing.Point(52, 55)
         Me.NumericPort6y.Margin = New System.Windows.Forms.Padding(4)
         Me.NumericPort6y.Maximum = New Decimal(New Integer() {999999, 0, 0, 0})
