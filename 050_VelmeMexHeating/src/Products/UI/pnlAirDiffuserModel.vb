@@ -49,7 +49,7 @@ Public Class pnlAirDiffuserModel
         ' limits leaves an empty drawing rather than the previous model's chart.
         vd.ActiveDocument.Model.Entities.RemoveAll()
         ' Any zero graph limit means the table has no usable curve range, so nothing is drawn.
-        If _table.Graph.Dpmin = 0 OrElse _table.Graph.Qmin = 0 OrElse _table.Graph.Qmax = 0 OrElse _table.Graph.Dpmax = 0 Then Return
+        If _table Is Nothing OrElse _table.Graph.Dpmin = 0 OrElse _table.Graph.Qmin = 0 OrElse _table.Graph.Qmax = 0 OrElse _table.Graph.Dpmax = 0 Then Return
 
         Dim chart = New AirDiffusersChart(_table, units)
         chart.Draw(New Drawings.Document(vd.ActiveDocument), Nothing)
