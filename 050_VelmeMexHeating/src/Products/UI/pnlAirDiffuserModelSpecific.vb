@@ -672,13 +672,13 @@ Partial Public Class pnlAirDiffuserModelSpecific
         map.Add("nextmodel", AddressOf NextModel)
         map.Add("previousmodel", AddressOf PreviousModel)
 
-        map.Add("exportexcel", Sub() ExportDBGridToExcel(GridTechnicalData, ""))
+        map.Add("exportexcel", Sub() ExportDBGridToExcel(If(_currentVisibleGrid = "GridTechnicalData", GridTechnicalData, GridConnections), ""))
 
         map.Add("copy", Sub() ClipboardCopy(False))
         map.Add("cut", Sub() ClipboardCopy(True))
         map.Add("paste", AddressOf ClipboardPaste)
 
-        map.Add("columnautofit", Sub() GridTechnicalData.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None))
+        map.Add("columnautofit", Sub() Call If(_currentVisibleGrid = "GridTechnicalData", GridTechnicalData, GridConnections).DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None))
 
 
         If map.ContainsKey(cmd) Then
