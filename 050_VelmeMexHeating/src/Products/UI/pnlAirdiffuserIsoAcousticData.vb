@@ -20,10 +20,10 @@ Public Class pnlAirdiffuserIsoAcousticData
 
 	Sub New(units As Units)
 		_units = units
+		InitializeComponent()
 		_xControls = New XControlList(Me, $"Heating\{Me.Name}", False)
 		Me._type = frmAcousticDataEditor.AirDiffuserTreenodeType.PressureDrop
 		_xControls.SetDatasource(_dbValue, "dbValue")
-		InitializeComponent()
 	End Sub
 
 	Sub UpdatePanel(dataRows As List(Of Vertex), type As frmAcousticDataEditor.AirDiffuserTreenodeType, title As String)
