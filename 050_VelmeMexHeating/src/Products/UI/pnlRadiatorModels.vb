@@ -32,7 +32,7 @@ Public Class pnlRadiatorModels
         Get
             ' The returned settings don't depend on which radiator is active. Only the type check
             ' decides between the shared settings and Nothing.
-            If TypeOf GridModels.ActiveRow.ListObject Is RadiatorModel Then
+            If GridModels.ActiveRow IsNot Nothing AndAlso TypeOf GridModels.ActiveRow.ListObject Is RadiatorModel Then
                 Dim m As RadiatorModel = GridModels.ActiveRow.ListObject
 
                 Return _RadConSettings
@@ -257,6 +257,7 @@ Public Class pnlRadiatorModels
                         RaiseEvent DataChanged(New Command(undoChanges, ""), Me)
                         _xModels.Update()
                     End If
+                    wiz.Dispose()
                 End If
 
         End Select
@@ -324,7 +325,7 @@ Public Class pnlRadiatorModels
         _xControls.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(False)
         _xControls.Localize(Language)
         _xModels.CurrentUnits = pnlProducts.Units.GetUnitDescriptions(True)
-        _xModels.Localize(_Language)
+        _xModels.Localize(Language)
     End Sub
 
     Public ReadOnly Property ResxFiles As List(Of String) Implements ILocalizable.ResxFiles
@@ -774,6 +775,7 @@ Public Class pnlRadiatorModels
                 If frm.ShowDialog = DialogResult.OK Then
                     RaiseEvent DataChanged(New Command(frm.GetUndoChanges(rt), ""), sender)
                 End If
+                frm.Dispose()
 
         End Select
     End Sub
