@@ -211,6 +211,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
     Private _ProcessingMouseUp As Boolean
 
     Private _BackgroundFigs As List(Of vdFigure) = New List(Of vdFigure)
+    Private _arrowCursor As Cursor
 
 #End Region
 
@@ -786,9 +787,9 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim sp As Double = _currentModel.UFHPlateTable.PipeSpacing
 
         Dim semiCentreX As Double = center.X
-        ' Rows start half a spacing above center.Y - Width/2 and step by one spacing. Each row
+        ' Rows start half a spacing above center.Y - Depth/2 and step by one spacing. Each row
         ' adds a lower and an upper half-circle chain around the same centre.
-        Dim semiCentreY As Double = center.Y - _currentModel.Width / 2 + sp / 2
+        Dim semiCentreY As Double = center.Y - _currentModel.Depth / 2 + sp / 2
 
         For i As Integer = 1 To _currentModel.MaxHorizontalPipes
             Dim currentCenter As Geometry.Point = New Geometry.Point(semiCentreX, semiCentreY)
@@ -1072,7 +1073,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
 
         vd.ActiveDocument.ShowUCSAxis = False
 
-        vd.SetCustomMousePointer(New Cursor(Utils.GetIcon("cursors\black_arrow.png").ToBitmap.GetHicon))
+        If _arrowCursor Is Nothing Then _arrowCursor = New Cursor(Utils.GetIcon("cursors\black_arrow.png").ToBitmap.GetHicon)
+        vd.SetCustomMousePointer(_arrowCursor)
 
 
         'lines for model
@@ -1498,7 +1500,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         ' Any button other than left ends the current tool. For CreateLine, the working polyline
         ' is appended to Paths directly, without an undoable command.
         If e.Button <> System.Windows.Forms.MouseButtons.Left Then
-            If _ActiveTool = ToolEnum.CreateLine Then
+            If _ActiveTool = ToolEnum.CreateLine AndAlso _ActionDrawPolyline IsNot Nothing AndAlso _ActionDrawPolyline.VertexesEditable.Count > 1 Then
                 _currentModel.Paths.Add(_ActionDrawPolyline)
             End If
             ResetTools()
@@ -1511,7 +1513,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         Dim p As VelmeMex.Geometry.Point = New VelmeMex.Geometry.Point(CType(_vd.ActiveDocument.ActiveLayOut.ActiveAction, ActionManager).OrthoPoint)
         Select Case _ActiveTool
             Case ToolEnum.CreateLine
-                _ActionDrawPolyline.VertexesEditable.Add(New VelmeMex.Geometry.Vertex(p))
+                _ActionDrawPolyline.VertexesEditable.Add(New VelmeMex.Geometry.Vertex(TestSnapPoint(p)))
 
             Case ToolEnum.MoveVertex, ToolEnum.ChangeBulge 'all changes have already been applied while drawing; the edited copy replaces the original here
                 ' Removing and re-adding moves the edited path to the end of Paths, which changes
@@ -1594,8 +1596,8 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         UpdateGeometry()
 
         ResetTools()
-        ' UpdateDrawing does not wait for the geometry thread, so it shows the junctions as they
-        ' are at that moment.
+        ' UpdateGeometry waits for the geometry thread, so UpdateDrawing shows the updated
+        ' junctions.
         UpdateDrawing()
     End Sub
 
@@ -1765,6 +1767,7 @@ Partial Public Class pnlUFHPlateSpecificForDeveloper
         bgr.IsBackground = False
         _GeometryThreads.Add(_currentModel, bgr)
         bgr.Start()
+        bgr.Join()
     End Sub
 
     Private _GeometryThreads As Dictionary(Of UFHPlateModel, Thread) = New Dictionary(Of UFHPlateModel, Thread)
