@@ -110,57 +110,57 @@ Public Class ProjectLibrariesManager
             End If
         Next
         'Control elements
-        If _project.RadiatorSettings.SinglePipeSystemDoubleValveFloorConnection Is oldTable Then
+        If Not _project.RadiatorSettings.SinglePipeSystemDoubleValveFloorConnection Is Nothing AndAlso _project.RadiatorSettings.SinglePipeSystemDoubleValveFloorConnection.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.SinglePipeSystemDoubleValveFloorConnection.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.SinglePipeSystemDoubleValveFloorConnection))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "SinglePipeSystemDoubleValveFloorConnection", newTable.Models(imod), _project.RadiatorSettings.SinglePipeSystemDoubleValveFloorConnection, Nothing, ""))
         End If
-        If _project.RadiatorSettings.SinglePipeSystemDoubleValveWallConnection Is oldTable Then
+        If Not _project.RadiatorSettings.SinglePipeSystemDoubleValveWallConnection Is Nothing AndAlso _project.RadiatorSettings.SinglePipeSystemDoubleValveWallConnection.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.SinglePipeSystemDoubleValveWallConnection.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.SinglePipeSystemDoubleValveWallConnection))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "SinglePipeSystemDoubleValveWallConnection", newTable.Models(imod), _project.RadiatorSettings.SinglePipeSystemDoubleValveWallConnection, Nothing, ""))
         End If
-        If _project.RadiatorSettings.SinglePipeSystemValveKitFloorConnection Is oldTable Then
+        If Not _project.RadiatorSettings.SinglePipeSystemValveKitFloorConnection Is Nothing AndAlso _project.RadiatorSettings.SinglePipeSystemValveKitFloorConnection.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.SinglePipeSystemValveKitFloorConnection.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.SinglePipeSystemValveKitFloorConnection))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "SinglePipeSystemValveKitFloorConnection", newTable.Models(imod), _project.RadiatorSettings.SinglePipeSystemValveKitFloorConnection, Nothing, ""))
         End If
-        If _project.RadiatorSettings.SinglePipeSystemValveKitWallConnection Is oldTable Then
+        If Not _project.RadiatorSettings.SinglePipeSystemValveKitWallConnection Is Nothing AndAlso _project.RadiatorSettings.SinglePipeSystemValveKitWallConnection.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.SinglePipeSystemValveKitWallConnection.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.SinglePipeSystemValveKitWallConnection))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "SinglePipeSystemValveKitWallConnection", newTable.Models(imod), _project.RadiatorSettings.SinglePipeSystemValveKitWallConnection, Nothing, ""))
         End If
-        If _project.RadiatorSettings.ThermostaticHead Is oldTable Then
+        If Not _project.RadiatorSettings.ThermostaticHead Is Nothing AndAlso _project.RadiatorSettings.ThermostaticHead.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.ThermostaticHead.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.ThermostaticHead))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "ThermostaticHead", newTable.Models(imod), _project.RadiatorSettings.ThermostaticHead, Nothing, ""))
         End If
-        If _project.RadiatorSettings.TwoPipeSystemDoubleValveFloorConnection Is oldTable Then
+        If Not _project.RadiatorSettings.TwoPipeSystemDoubleValveFloorConnection Is Nothing AndAlso _project.RadiatorSettings.TwoPipeSystemDoubleValveFloorConnection.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.TwoPipeSystemDoubleValveFloorConnection.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.TwoPipeSystemDoubleValveFloorConnection))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "TwoPipeSystemDoubleValveFloorConnection", newTable.Models(imod), _project.RadiatorSettings.TwoPipeSystemDoubleValveFloorConnection, Nothing, ""))
         End If
-        If _project.RadiatorSettings.TwoPipeSystemDoubleValveWallConnection Is oldTable Then
+        If Not _project.RadiatorSettings.TwoPipeSystemDoubleValveWallConnection Is Nothing AndAlso _project.RadiatorSettings.TwoPipeSystemDoubleValveWallConnection.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.TwoPipeSystemDoubleValveWallConnection.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.TwoPipeSystemDoubleValveWallConnection))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "TwoPipeSystemDoubleValveWallConnection", newTable.Models(imod), _project.RadiatorSettings.TwoPipeSystemDoubleValveWallConnection, Nothing, ""))
         End If
-        If _project.RadiatorSettings.TwoPipeSystemInletValveAngle Is oldTable Then
+        If Not _project.RadiatorSettings.TwoPipeSystemInletValveAngle Is Nothing AndAlso _project.RadiatorSettings.TwoPipeSystemInletValveAngle.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.TwoPipeSystemInletValveAngle.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.TwoPipeSystemInletValveAngle))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "TwoPipeSystemInletValveAngle", newTable.Models(imod), _project.RadiatorSettings.TwoPipeSystemInletValveAngle, Nothing, ""))
         End If
-        If _project.RadiatorSettings.TwoPipeSystemInletValveStraight Is oldTable Then
+        If Not _project.RadiatorSettings.TwoPipeSystemInletValveStraight Is Nothing AndAlso _project.RadiatorSettings.TwoPipeSystemInletValveStraight.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.TwoPipeSystemInletValveStraight.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.TwoPipeSystemInletValveStraight))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "TwoPipeSystemInletValveStraight", newTable.Models(imod), _project.RadiatorSettings.TwoPipeSystemInletValveStraight, Nothing, ""))
         End If
-        If _project.RadiatorSettings.TwoPipeSystemOutletValveAngle Is oldTable Then
+        If Not _project.RadiatorSettings.TwoPipeSystemOutletValveAngle Is Nothing AndAlso _project.RadiatorSettings.TwoPipeSystemOutletValveAngle.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.TwoPipeSystemOutletValveAngle.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.TwoPipeSystemOutletValveAngle))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "TwoPipeSystemOutletValveAngle", newTable.Models(imod), _project.RadiatorSettings.TwoPipeSystemOutletValveAngle, Nothing, ""))
         End If
-        If _project.RadiatorSettings.TwoPipeSystemOutletValveStraight Is oldTable Then
+        If Not _project.RadiatorSettings.TwoPipeSystemOutletValveStraight Is Nothing AndAlso _project.RadiatorSettings.TwoPipeSystemOutletValveStraight.PipeAccessoryTable Is oldTable Then
             Dim imod As Integer = Math.Max(0, _project.RadiatorSettings.TwoPipeSystemOutletValveStraight.PipeAccessoryTable.Models.IndexOf(_project.RadiatorSettings.TwoPipeSystemOutletValveStraight))
             imod = Math.Min(imod, newTable.Models.Count() - 1)
             changes.Add(New Undo.UndoableChange(_project.RadiatorSettings, "TwoPipeSystemOutletValveStraight", newTable.Models(imod), _project.RadiatorSettings.TwoPipeSystemOutletValveStraight, Nothing, ""))
