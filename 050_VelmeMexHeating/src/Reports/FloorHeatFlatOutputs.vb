@@ -75,7 +75,8 @@ Public Class FloorHeatFlatOutputs
 
 
         Dim FlatName As String = Data.Datatables.GetTextFieldValueFromTable(_dtFlats, "Name", "ID = " & rowFlatLevel("ID").ToString)
-        Dim LevelName As String = Data.Datatables.GetTextFieldValueFromTable(_dtLevels, "Name", "ID = " & GetLevelID(rowFlatLevel).ToString)
+        Dim LevelIDs As List(Of String) = GetLevelIDs(rowFlatLevel)
+        Dim LevelName As String = String.Join(", ", LevelIDs.ConvertAll(Function(id As String) Data.Datatables.GetTextFieldValueFromTable(_dtLevels, "Name", "ID = " & id)).ToArray())
 
         ' The nine widths must match the nine cells per row. The header spans 3+6 and the totals
         ' row spans 3 plus six values.
@@ -100,7 +101,7 @@ Public Class FloorHeatFlatOutputs
             Dim _UNDERFLOOR_Qsum As Double
 
             ' Set the sort and filter options for the rooms which in turn control what info is reported
-            Dim dvView As New DataView(_dtuRooms.DataTable, "FlatID=" & rowFlatLevel("ID").ToString & " AND LevelID=" & GetLevelID(rowFlatLevel), "ID ASC", DataViewRowState.CurrentRows)
+            Dim dvView As New DataView(_dtuRooms.DataTable, "FlatID=" & rowFlatLevel("ID").ToString & " AND LevelID IN (" & String.Join(",", LevelIDs.ToArray()) & ")", "ID ASC", DataViewRowState.CurrentRows)
             For Each drv As DataRowView In dvView
                 ' Room keys combine level, flat and room, for example "L:2#F:5#R:31". A room that
                 ' is missing from "Rooms" is left out of both the rows and the totals.
@@ -157,6 +158,15 @@ Public Class FloorHeatFlatOutputs
             ' totals.
             Return -1
         End If
+    End Function
+    Private Function GetLevelIDs(ByVal drFlat As DataRow) As List(Of String)
+        ' All levels linked to the flat; -1 when there are none, so the room filter matches nothing.
+        Dim LevelIDs As New List(Of String)
+        For Each drv As DataRowView In New DataView(_dtFlatsLevels, "FlatID = " & drFlat("ID").ToString, "", DataViewRowState.CurrentRows)
+            LevelIDs.Add(CInt(drv("LevelID")).ToString)
+        Next
+        If LevelIDs.Count = 0 Then LevelIDs.Add("-1")
+        Return LevelIDs
     End Function
     Private Function GetHeaderTable() As Table
         ' Each label gives the English text first and the Greek text second.
