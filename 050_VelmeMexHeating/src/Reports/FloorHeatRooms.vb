@@ -75,6 +75,7 @@ Public Class FloorHeatRooms
 
         ' OrderBy is stable, so rooms in the same flat keep the order the project returns them in.
         Dim orderedRooms As List(Of Room) = _project.Rooms(Nothing, Nothing).ToList.OrderBy(Function(r As Room) r.ArchRoom.FlatName).ToList
+        Dim lastReportedRoom As Room = orderedRooms.LastOrDefault(Function(r As Room) r.ArchRoom.Flat IsNot Nothing AndAlso Not (r.GetUFHCircuits.Count = 0 AndAlso r.UNDERFLOOR_Ld < 1))
         For Each room As Room In orderedRooms
 
             ' Rooms outside a flat are skipped because the section header and bookmark need the
@@ -107,9 +108,9 @@ Public Class FloorHeatRooms
             MyBase.Content.Add(New VelmeMex.Documents.Paragraph(" ", _doc.GetStyle("ExtraSmall"), -1))
             MyBase.Content.Add(GetBody2Table(room))
 
-            ' The page break is left out only when this room is the last one in the ordered list,
-            ' compared by reference.
-            If room IsNot orderedRooms.Last Then
+            ' The page break is left out only when this room is the last reported one in the ordered
+            ' list, compared by reference.
+            If room IsNot lastReportedRoom Then
                 MyBase.Content.Add(New VelmeMex.Documents.PageBreak)
             End If
 
