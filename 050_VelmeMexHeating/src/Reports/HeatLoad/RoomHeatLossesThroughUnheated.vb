@@ -140,8 +140,8 @@ Namespace Reports.HeatLoad
         Private Function AddThermalBridgeRowCellValues(table As Table, bridge As ThermalBridge) As Decimal
             table.AddCell(bridge.Name)
             table.AddCell(bridge.CodeAndLibName)
-            table.AddCell(bridge.Length.ToString("N" & 2), , , HorizontalAlignments.Center)
             table.AddCell(bridge.Psi.ToString("N" & 3), , , HorizontalAlignments.Center)
+            table.AddCell(bridge.Length.ToString("N" & 2), , , HorizontalAlignments.Center)
             ' The b_u column here shows the project-wide ek setting, which is the same on every
             ' bridge row.
             table.AddCell(project.HeatingSettings.EN12831Settings.ek.ToString("N" & 3), , , HorizontalAlignments.Center)
