@@ -93,9 +93,9 @@ Public Class HeatLossesListDIN4701
 
             Dim SumQN As Double = 0.0
 
-            ' Every flat of the building gets a section. A flat with no heated rooms still prints
+            ' Every flat in the chosen list gets a section. A flat with no heated rooms still prints
             ' headers and a zero totals row.
-            For Each MyFlat As VelmeMex.Architectural.Elements.Flat In _Building.Flats
+            For Each MyFlat As VelmeMex.Architectural.Elements.Flat In _Flats
                 SumQN += AddElements(MyFlat)
                 Content.Add(New Paragraph(" ", _Doc.GetStyle("ExtraSmall")))
 
@@ -195,7 +195,7 @@ Public Class HeatLossesListDIN4701
                 .AddCell(SumQT.ToString("N1"))
                 .AddCell(SumQINF.ToString("N1"))
                 .AddCell(SumQV.ToString("N1"))
-                .AddCell(SumQN.ToString("N0"))
+                .AddCell(SumQN.ToString("N1"))
             End With
 
             Content.Add(Table)
