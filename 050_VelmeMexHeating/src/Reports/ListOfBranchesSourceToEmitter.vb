@@ -105,9 +105,9 @@ Namespace Reports
 			' Any exception is swallowed, and the list is returned as far as it got, which may be
 			' only partly deduplicated.
 			Try
+				routesFromSourceToEmitters = routesFromSourceToEmitters.Where(Function(prts) prts.Count > 0).ToList()
 				If routesFromSourceToEmitters.Count <= 1 Then Return routesFromSourceToEmitters
 				Dim index = 0
-				routesFromSourceToEmitters = routesFromSourceToEmitters.Where(Function(prts) prts.Count > 0).ToList()
 				Do
 					Dim currentRoute = routesFromSourceToEmitters(index)
 
@@ -210,19 +210,18 @@ Namespace Reports
 
 
 			Dim routesFromSourceToEmitters = _project.Building.Elements.OfType(Of Elements.HeatEmitter).Select(checkExisting).ToList()
-			' Deduplication here runs over the routes of every generator before they are filtered
-			' by generator. A route of this generator can therefore be dropped because another
-			' generator's route has the same ending. pr(0) needs each remaining route to be
-			' non-empty.
-			routesFromSourceToEmitters = RemoveDuplicateCircuits(routesFromSourceToEmitters) _
-				.Where(Function(pr) pr(0).FromElement Is heatGenerator).ToList()
+			' Routes are filtered by generator first and deduplicated after, so only routes of
+			' this generator are compared with each other. Empty routes are skipped before pr(0)
+			' is read.
+			routesFromSourceToEmitters = RemoveDuplicateCircuits(routesFromSourceToEmitters _
+				.Where(Function(pr) pr.Count > 0 AndAlso pr(0).FromElement Is heatGenerator).ToList())
 
 			Dim UFemitters = _project.Building.Elements.OfType(Of Elements.UnderfloorCircuit).Where(
 													Function(ufc) ufc.IsConnected).Select(
 													Function(he) he.GetPipeRoutesFromHeatGenerator())
 
 			' Connected underfloor routes are filtered by generator first and deduplicated after,
-			' which is the reverse of the emitter routes above.
+			' as with the emitter routes above.
 			Dim routesFromSourceToEmittersLoop2 = UFemitters.Where(
 						Function(pr) pr(0).FromElement Is heatGenerator).Distinct().ToList()
 			routesFromSourceToEmittersLoop2 = RemoveDuplicateCircuits(routesFromSourceToEmittersLoop2)
