@@ -248,7 +248,7 @@ Namespace Reports
 				AddRow(table, _strings.LocalizedString("ValveClosedPosition"), "N", String.Format("{0:N2}", opc.Valve_Turns_Balanced), "Turns")
 				AddRow(table, _strings.LocalizedString("ValveKvNumber"), "k<sub>V,bal</sub>", String.Format("{0:N2}", opc.Valve_kv_Balanced), "")
 				AddRow(table, _strings.LocalizedString("RadiatorValvePressureDrop"), "Δp<sub>switch</sub>", String.Format("{0:N2}", opc.Z2), _unitPD)
-				AddRow(table, _strings.LocalizedString("BalancingValvePressureDrop"), "Δp<sub>valve,FO</sub>", String.Format("{0:N2}", opc.Z3_BAL), _unitPD)
+				AddRow(table, _strings.LocalizedString("BalancingValvePressureDrop"), "Δp<sub>valve,bal</sub>", String.Format("{0:N2}", opc.Z3_BAL), _unitPD)
 				AddRow(table, _strings.LocalizedString("RestFittingPressureDrop"), "Z", String.Format("{0:N2}", opc.Z1), _unitPD)
 				AddRow(table, _strings.LocalizedString("FrictionPressureDrop"), "R = r x L", String.Format("{0:N2}", opc.TubeR), _unitPD)
 				AddRow(table, _strings.LocalizedString("TotalPressureDrop"), "Δp<sub>circuit,bal</sub>", String.Format("{0:N2}", opc.PD_BAL), _unitPD)
