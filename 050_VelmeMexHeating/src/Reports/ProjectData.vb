@@ -221,7 +221,7 @@ Namespace Reports
                 AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_DIN4701_HK%%"), "Hk", String.Format("{0:N2}", _project.HeatingSettings.DIN4701.HK), "")
                 AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_DIN4701_RK%%"), "Rk", String.Format("{0:N2}", _project.HeatingSettings.DIN4701.RK), "")
 
-                AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_DEF_ROOM_H%%"), "Rk", String.Format("{0:N2}", _project.HeatingSettings.DEF_ROOM_H), _unitL)
+                AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_DEF_ROOM_H%%"), "h", String.Format("{0:N2}", _project.HeatingSettings.DEF_ROOM_H), _unitL)
 
             End With
 
@@ -235,7 +235,7 @@ Namespace Reports
                 .AddCell(_strings.LocalizedString("%%HydrolicCalculations%%"), _doc.GetStyle("HeaderLarge"), Documents.Document.ReportTableHeaderColor, , , 4, 1)
 
                 AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_THITA_V%%"), "θv", String.Format("{0:N1}", _project.HeatingSettings.Thita_V_RAD), _unitT)
-                AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_THITA_R%%"), "θv", String.Format("{0:N1}", _project.HeatingSettings.Thita_R_RAD), _unitT)
+                AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_THITA_R%%"), "θr", String.Format("{0:N1}", _project.HeatingSettings.Thita_R_RAD), _unitT)
                 AddFourColumnsRow(t, _strings.LocalizedString("%%Descr_DENSITY%%"), "d", String.Format("{0:N1}", _project.PipeSettings.DENSITY), _unitD)
                 ' The unit text is fixed rather than taken from the project units. Its decimal
                 ' comma is literal whatever the culture, and the stored value prints as-is with
