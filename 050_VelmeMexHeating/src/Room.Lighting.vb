@@ -198,7 +198,7 @@ Public Class RoomLighting
 	''' </summary>
 	Public Shared Function GetSample(ByVal room As Room) As RoomLighting
 		Return New RoomLighting(room) With {
-			.RadiantFraction = 0.5,
+			.RadiantFraction = 50,
 			.Quantity = 4,
 			.BallastFactor = 0.4,
 			.UnitEnum = CoolingSettings.InternalLoadUnit.Watt
