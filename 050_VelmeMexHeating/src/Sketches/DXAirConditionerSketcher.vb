@@ -129,7 +129,7 @@ Public Class DXAirConditionerSketcher
                                       split.IndoorLegendWidth, Geometry.Angle.DToR(split.IndoorLegendAngle, False), textColor, False))
 
                 'Add connection line from legendBoundingBox to ElementBoundingBox
-                sketch.Figures.AddRange(GetConnectionLineFromIndoorSplitToLegend(document, split, penColor))
+                sketch.Figures.AddRange(GetConnectionLineFromIndoorSplitToLegend(document, split, textColor))
             End If
         End If
 
