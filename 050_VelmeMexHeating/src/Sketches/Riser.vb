@@ -217,7 +217,7 @@ Namespace Sketches
                         p1 = rmSk1.GetNextSecondarySupplyPoint(leadingPR)
                         p2 = rmSk1.GetNextSecondaryReturnPoint(leadingPR)
                     End If
-                ElseIf typeSk1.Contains("HeatGeneratorSketch") Then
+                ElseIf typeSk1.Contains("HeatGeneratorRiserSketch") Then
                     Dim spp As gPoint = New gPoint(p1)
                     figures.AddRange(Riser.GetPipeRouteDataFigures(Document, spp, leadingPR))
                     PR1 = leadingPR?.ToElement?.Name
