@@ -540,18 +540,22 @@ Public Class AirDiffuserTool
                 Dim frm As New frmShowAirDiffuserGraph(dif, DiffuserCurveType.PressureDrop)
                 frm.Text = $"{dif.Name} : {Strings("GraphPressureDrop")}, Δpt=f(Q)"
                 frm.ShowDialog()
+                frm.Dispose()
             Case "v_max"
                 Dim frm As New frmShowAirDiffuserGraph(dif, DiffuserCurveType.Velocity)
                 frm.Text = $"{dif.Name} : {Strings("GraphVelocity")}, V=f(Q)"
                 frm.ShowDialog()
+                frm.Dispose()
             Case "lwa_max"
                 Dim frm As New frmShowAirDiffuserGraph(dif, DiffuserCurveType.NoiseLevel)
                 frm.Text = $"{dif.Name} : {Strings("GraphNoiseLevel")}, Lwa=f(Q)"
                 frm.ShowDialog()
+                frm.Dispose()
             Case "t05_max"
                 Dim frm As New frmShowAirDiffuserGraph(dif, DiffuserCurveType.Throw_V3)
                 frm.Text = $"{dif.Name} : {Strings("GraphThrow")}, T05=f(Q)"
                 frm.ShowDialog()
+                frm.Dispose()
         End Select
 
         Return changes
@@ -577,12 +581,13 @@ Public Class AirDiffuserTool
     Private Shared Function SelectModel(ByVal element As VelmeMex.Heating.Elements.AirDiffuser) As Model
         Dim categ As Categories = VelmeMex.Products.Manager.Instance.GetModelCategory(element.Model)
         Dim tables = element.Project.GetProductTables(categ)
-        Dim frm As New frmSelectProjectProducts(categ, tables, element.Project)
-        If frm.ShowDialog(element.Model) = DialogResult.OK Then
-            Return frm.SelectedModel
-        Else
-            Return Nothing
-        End If
+        Using frm As New frmSelectProjectProducts(categ, tables, element.Project)
+            If frm.ShowDialog(element.Model) = DialogResult.OK Then
+                Return frm.SelectedModel
+            Else
+                Return Nothing
+            End If
+        End Using
 
     End Function
 
@@ -814,14 +819,14 @@ Public Class AirDiffuserTool
             ' Get current room based on current point
             Dim currentRoom = element.Floor.Building.GetRooms(element.Floor).FirstOrDefault(Function(r) r.IsPointInside(displacedPoint, 0.05))
             ' If the new room is different...
-            If Not currentRoom Is Nothing AndAlso Not element.Room Is Nothing AndAlso Not currentRoom Is element.Room.ArchRoom Then
+            If Not currentRoom Is Nothing AndAlso (element.Room Is Nothing OrElse Not currentRoom Is element.Room.ArchRoom) Then
 
                 ' The message names the flat only when the flat changes, and the room whenever the
                 ' room changes.
                 cpComment = Strings("Msg_ElementMovedTo", element.Name)
 
                 ' Check if step into a new flat
-                If Not currentRoom.Flat Is Nothing AndAlso Not currentRoom.Flat Is element.Room.ArchRoom.Flat Then _
+                If Not currentRoom.Flat Is Nothing AndAlso Not currentRoom.Flat Is element.Room?.ArchRoom.Flat Then _
                     cpComment &= $" {Strings("Msg_Flat", currentRoom.Flat.Name)},"
 
                 cpComment &= $" {Strings("Msg_Room", currentRoom.Name)}"
