@@ -715,7 +715,7 @@ Namespace Tools
 			Dim figures As New List(Of vdFigure)
 			If DownPoint.Type = aPoint.PointType.Legend Then
 				' An indoor legend drag produces no preview figures.
-				If DownPoint.Tag.ToLowerInvariant = "indoor" Then
+				If DownPoint.Tag IsNot Nothing AndAlso DownPoint.Tag.ToLowerInvariant = "indoor" Then
 					If TypeOf Element Is DXAirConditioner Then
 						Dim dx = CType(Element, DXAirConditioner)
 					End If
@@ -729,7 +729,7 @@ Namespace Tools
 					Dim dxAC As DXAirConditioner = CType(Element, DXAirConditioner)
 					' An indoor body drag produces no preview figures either, so nothing is drawn
 					' but the matrix step still runs.
-					If DownPoint.Tag.ToLowerInvariant = "indoor" Then
+					If DownPoint.Tag IsNot Nothing AndAlso DownPoint.Tag.ToLowerInvariant = "indoor" Then
 					Else
 						figures.AddRange(dxAC.GetSketch(Document.vdDoc, False, Sketcher2D.SketchType.Preview).Figures)
 					End If
@@ -836,7 +836,8 @@ Namespace Tools
 				If Type = AirConditionerType.DXSplitSystem Then
 					_DXAirConditionerSplitSystemPreview.Point = _IndoorPoint2
 					_DXAirConditionerSplitSystemPreview.IndoorPoint = point1
-					_DXAirConditionerSplitSystemPreview.Angle = Angle.RToD(newAngleInRads)
+					_DXAirConditionerSplitSystemPreview.Angle = _angleInDegrees
+					_DXAirConditionerSplitSystemPreview.IndoorAngle = Angle.RToD(newAngleInRads)
 					_DXAirConditionerSplitSystemPreview.UpdateGeometry()
 					Figures.AddRange(_DXAirConditionerSplitSystemPreview.GetSketchIndoorUnit(document, False, Sketcher2D.SketchType.Preview).Figures)
 				End If
