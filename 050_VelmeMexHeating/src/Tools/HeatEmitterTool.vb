@@ -1014,7 +1014,7 @@ Namespace Tools
 						propGrid.Properties("SpigotOutletDistance").AllowEdit = fcu.PlenumOutletDataSource = FanCoilUnit.FCU_PlenumDataSource.ByUser
 					End If
 				
-				Case "gwdesignmode"
+				Case "gwdesignmode", "gwmode"
 					If TypeOf BoundObject Is FanCoilUnit Then
 						Dim fcu As FanCoilUnit = CType(BoundObject, FanCoilUnit)
 						propGrid.Properties("G").AllowEdit = fcu.GwDesignMode = FCU_DesignWaterFlowMode.ByUser
