@@ -411,7 +411,7 @@ Namespace Tools
                                 "ModelSizingForm", "GraphAxisTa", "GraphAxisQ", "Two", "ElectricHeaterFlag", "CrossSectionIndex",
                                 "Point", "Elevation", "Angle", "LegendVisible", "LegendPoint", "LegendAngle", "LegendTextHeight",
                                 "IndoorPoint", "IndoorElevation", "IndoorAngle", "IndoorLegendVisible", "IndoorLegendPoint",
-                                "IndoorLegendAngle", "IndoorLegendPoint", "InletAccessories", "OutletAccessories"
+                                "IndoorLegendAngle", "IndoorLegendTextHeight", "InletAccessories", "OutletAccessories"
                             })
 
                             pg = proGrid.Properties("IndoorPoint")
@@ -495,9 +495,8 @@ Namespace Tools
                     Case CentralHeating.ProjectShowObjectsLegend.ToAllObjects
                         proGrid.Properties("LegendVisible").Visible = False
                         proGrid.Properties("LegendTextHeight").Visible = False
-                        ' Indoor legend properties exist only for split heat pumps, and
-                        ' IndoorLegendTextHeight is never added, so both are checked for before
-                        ' being hidden.
+                        ' Indoor legend properties exist only for split heat pumps, so both are
+                        ' checked for before being hidden.
                         If proGrid.Properties.ContainsKey("IndoorLegendVisible") Then proGrid.Properties("IndoorLegendVisible").Visible = False
                         If proGrid.Properties.ContainsKey("IndoorLegendTextHeight") Then proGrid.Properties("IndoorLegendTextHeight").Visible = False
 
@@ -938,7 +937,7 @@ Namespace Tools
                     Case GeneratorType.HeatPump
                         _HeatPumpPreview.Point = _Point1
                         _HeatPumpPreview.IndoorPoint = pt
-                        _HeatPumpPreview.Angle = Geometry.Angle.RToD(rotAngle)
+                        _HeatPumpPreview.IndoorAngle = Geometry.Angle.RToD(rotAngle)
                         _HeatPumpPreview.UpdateGeometry()
                         figures.AddRange(CType(_HeatPumpPreview.GetSketchIndoorUnit(document, selected:=False, sketchType:=Architectural.Sketches.Sketcher2D.SketchType.Preview).Figures, IEnumerable(Of VectorDraw.Professional.vdPrimaries.vdFigure)))
                     Case Else
