@@ -218,7 +218,7 @@ Public Class HeatRecoveryVentilatorTool
 
     Public ReadOnly Property TypeOfElementsCreated As Type Implements ITool.TypeOfElementsCreated
         Get
-            Return GetType(AirDiffuser)
+            Return GetType(HeatRecoveryVentilator)
         End Get
     End Property
     Public ReadOnly Property Name As String Implements ITool.Name
@@ -619,15 +619,15 @@ Public Class HeatRecoveryVentilatorTool
             Dim targetRoom = element.Floor.Building.GetRooms(element.Floor).
                 FirstOrDefault(Function(r As Architectural.Elements.Room) r.IsPointInside(toPoint, 0.05))
 
-            ' A room change is recorded only when the point lands in a room, the element already
-            ' has a room, and the two differ. Dropping the HRV outside every room keeps its
+            ' A room change is recorded only when the point lands in a room that differs from the
+            ' element's current room, or the element has no room. Dropping the HRV outside every room keeps its
             ' current room. targetRoom is an architectural room, so it is compared with ArchRoom
             ' and mapped back through project.GetRoom.
-            If targetRoom IsNot Nothing AndAlso element.Room IsNot Nothing AndAlso targetRoom IsNot element.Room.ArchRoom Then
+            If targetRoom IsNot Nothing AndAlso (element.Room Is Nothing OrElse targetRoom IsNot element.Room.ArchRoom) Then
                 desc = MyStrings("Msg_ElementMovedTo", element.Name)
                 ' The flat name is added to the message only when the move crosses into a
                 ' different flat.
-                If targetRoom.Flat IsNot Nothing AndAlso targetRoom.Flat IsNot element.Room.ArchRoom.Flat Then
+                If targetRoom.Flat IsNot Nothing AndAlso targetRoom.Flat IsNot element.Room?.ArchRoom.Flat Then
                     desc = $"{desc} {MyStrings("Msg_Flat", targetRoom.Flat.Name)},"
                 End If
                 desc = $"{desc} {MyStrings("Msg_Room", targetRoom.Name)}"
