@@ -499,9 +499,9 @@ Namespace Tools
 					Topic = $"{Topic}generator/properties"
 				Case TypeOf element Is VelmeMex.Piping.Elements.Manifold
 					If DirectCast(element, VelmeMex.Piping.Elements.Manifold).ModelTable.ManifoldType = VelmeMex.Piping.Products.TypeOfManifold.BoilerRoomManifold Then
-						Topic += "manifold/properties"
-					Else
 						Topic += "boilerroom-manifold"
+					Else
+						Topic += "manifold/properties"
 					End If
 				Case TypeOf element Is VelmeMex.Piping.Elements.Pump
 					Topic += "circulation-pump/properties"
