@@ -207,6 +207,7 @@ Namespace Tools
             ' junction step above can resize fittings and accessories on routes that were already
             ' calculated earlier in the loop.
             For Each p As Piping.Elements.PipeRoute In pipeRoutes
+                If Not Project.PipeRoutes.Contains(p) Then Continue For
                 p.Calculate()
             Next
 
