@@ -37,6 +37,8 @@ Namespace Tools
 			Dim f As New frmProjectObjectsLegendSettings(Project, AddressOf ResketchObjectsAfterProjectLegendSettings)
 			AddHandler f.DataChanged, AddressOf ProjectPipesTagSettings_Changed
 			f.ShowDialog()
+			RemoveHandler f.DataChanged, AddressOf ProjectPipesTagSettings_Changed
+			f.Dispose()
 			' This is raised once the dialog closes, whether or not any setting was changed.
 			RaiseEvent Generic("projectchanged")
 
@@ -51,6 +53,7 @@ Namespace Tools
 			'---Show the window
 			Dim f As New frmCalculateAndCheckProject(Project, AddressOf ResketchElementsAfterCalculation)
 			f.ShowDialog()
+			f.Dispose()
 			' This is raised once the dialog closes, whether or not a calculation was run.
 			RaiseEvent Generic("projectchanged")
 		End Sub
@@ -120,7 +123,7 @@ Namespace Tools
 			Dim SimpleRooms = Building.Rooms.Where(Function(r) r.Floor Is Building.ActiveFloor)
 			' Legends are collected from every floor, unlike the emitters and rooms above, which
 			' come from the active floor only.
-			Dim Legends = Building.Elements.Where(Function(e) e.GetType.IsAssignableFrom(GetType(SymbolsLegend))).ToList
+			Dim Legends = Building.Elements.Where(Function(e) GetType(SymbolsLegend).IsAssignableFrom(e.GetType)).ToList
 
 			' As elements from the start: lists of unrelated kinds have no common type to join them in.
 			Return (rads.Cast(Of Element).Concat(ucs).Concat(mfs).Concat(fans).Concat(SimpleRooms).Concat(Legends))
@@ -361,14 +364,14 @@ Namespace Tools
 		Public Sub PrefilterCommand(ByVal c As Command) Implements IEditingTools.PrefilterCommand
 			Dim PipeRoutesToDelete As New List(Of Heating.Elements.PipeRoute)
 			Dim helperPiping = New PipingExtraTools(_project)
-			' The piping helper filters the command first, before any heating-specific changes are
-			' added below.
-			helperPiping.PrefilterCommand(c, PipeRoutesToDelete.Cast(Of Piping.Elements.PipeRoute).ToList)
 			If TypeOf c Is DeleteFloorCommand Then
 				HandleDeleteFloorCommand(c, PipeRoutesToDelete)
 			ElseIf TypeOf c Is DeleteElementsCommand Then
 				HandleDeleteElementsCommand(c, PipeRoutesToDelete)
 			End If
+			' The piping helper filters the command after the heating-specific handlers have
+			' collected the pipe routes to delete.
+			helperPiping.PrefilterCommand(c, PipeRoutesToDelete.Distinct.Cast(Of Piping.Elements.PipeRoute).ToList)
 			' This must run after both handlers. Deleting two circuits that share a route adds the
 			' same pipe and route removals once per circuit, and these are collapsed here.
 			c.RemoveDuplicateChanges()

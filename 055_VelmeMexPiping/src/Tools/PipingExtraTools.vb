@@ -56,7 +56,7 @@ Namespace Tools
             Dim pRoutesDeletingWithFloor = project.PipeRoutes.Cast(Of PipeRoute).Where(Function(pr) pr.GetPipes(PipeRunningFluid.Undefined).Any(Function(p) p.Floor Is cmd.Floor)).ToList()
             ' The caller's list is extended in place, so the caller sees the routes removed with
             ' the floor.
-            pRoutesToDelete.AddRange(pRoutesDeletingWithFloor)
+            pRoutesToDelete.AddRange(pRoutesDeletingWithFloor.Except(pRoutesToDelete).ToList())
             'delete them explicitly so we have changes for the underlaying structure
             pRoutesToDelete.
                 ToList.ForEach(
