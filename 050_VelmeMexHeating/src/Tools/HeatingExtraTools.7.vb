@@ -158,9 +158,8 @@ Partial Public Class HeatingExtraTools
             pg.Properties("Bu").Visible = Not CType(selection(0), Room).ArchRoom.IsHeated
             pg.Properties("Volume").AllowEdit = True
             pg.Properties("QN").AllowEdit = currentRoom.QNMode = CentralHeating.RoomCalculationMode.Manually
-            ' Height starts editable whatever QNMode is; only a later QNMode change ties it to the
-            ' mode.
-            pg.Properties("Height").AllowEdit = True
+            ' Height is editable only outside manual QNMode, as after a later QNMode change.
+            pg.Properties("Height").AllowEdit = currentRoom.QNMode <> CentralHeating.RoomCalculationMode.Manually
 
             ' Categories are hidden after Initialize so they follow the room's current flags.
             ' PropertyGridChangedData shows them again when the flags change.
