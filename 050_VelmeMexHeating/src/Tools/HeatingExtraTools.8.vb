@@ -205,7 +205,7 @@ Namespace Tools
         Private Function GetPipeRoutes(origin As PipeRoute) As List(Of PipeRoute)
             Dim ListOfpipeRoutes As New List(Of PipeRoute)
             For Each pipeRoute As PipeRoute In _project.PipeRoutes
-                If pipeRoute.FromElement.Guid.ToString = origin.guid.ToString Then
+                If pipeRoute.FromElement IsNot Nothing AndAlso pipeRoute.FromElement.Guid.ToString = origin.guid.ToString Then
                     ListOfpipeRoutes.Add(pipeRoute)
                 End If
             Next
