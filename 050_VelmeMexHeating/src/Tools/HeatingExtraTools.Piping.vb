@@ -203,6 +203,7 @@ Namespace Tools
             cnt.Reverse()
             changes.Add(New UndoableChange(circuit, "PerimeterPolyline", cnt, circuit.PerimeterPolyline))
           End If
+          If changes.Count = 0 Then Return Nothing
           changes(changes.Count - 1).ElementModified = circuit
           Dim undoCommand As New UndoCommands.ArchElementCommand(changes)
           RaiseEvent UndoableCommand(undoCommand)
@@ -222,6 +223,7 @@ Namespace Tools
             cnt.ReorderVertices(1)
             changes.Add(New UndoableChange(circuit, "PerimeterPolyline", cnt, circuit.PerimeterPolyline))
           End If
+          If changes.Count = 0 Then Return Nothing
           changes(changes.Count - 1).ElementModified = circuit
           Dim undoCommand As New UndoCommands.ArchElementCommand(changes)
           RaiseEvent UndoableCommand(undoCommand)
@@ -289,6 +291,8 @@ Namespace Tools
       Dim dlg As New Piping.UI.frmProjectPipesTagSettings(Me.Project, AddressOf ResketchPipesAfterProjectTagSettings)
       AddHandler dlg.DataChanged, AddressOf ProjectPipesTagSettings_Changed
       dlg.ShowDialog()
+      RemoveHandler dlg.DataChanged, AddressOf ProjectPipesTagSettings_Changed
+      dlg.Dispose()
       ' "projectchanged" is raised after the dialog closes, whatever the dialog result was.
       RaiseEvent Generic("projectchanged")
     End Sub
