@@ -238,6 +238,8 @@ Public Class TreeLoader
             Return CType(treeNode.Tag, Tuple(Of Architectural.Elements.Flat, Architectural.Elements.Floor)).Item2.Name
         ElseIf nt = NodeType.AirConditionedRoom Then
             Return CType(treeNode.Tag, Room).NamePlusAreaAndRSH
+        ElseIf nt = NodeType.NonAirConditionedRoom Then
+            Return CType(treeNode.Tag, Room).ArchRoom.Name
         ElseIf nt = NodeType.NonAirConditionedSpaces Then
             Return SimpleLocalization.L("Non air-conditioned spaces", "Μη κλιματιζόμενοι χώροι")
         ElseIf nt = NodeType.ZoneSummary Then
@@ -314,6 +316,7 @@ Public Class TreeLoader
                 {"ZonePsychrometry", "Common\ahu.png"},
                 {"Flat", "Heating\space_heated_16.png"},
                 {"FlatUnHeated", "Heating\space_unheated_16.png"},
+                {"FlatNonAirConditioned", "Heating\space_unheated_16.png"},
                 {"Floor", "Heating\level_heated_16.png"},
                 {"FloorUnHeated", "Heating\level_unheated_16.png"},
                 {"Room", "Common\room_16x16.png"},
