@@ -154,9 +154,10 @@ Namespace UI.CoolingLoad
 
 		Public Function Action(cmd As String, Optional arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
 			If cmd = "UpdateResults" Then
-				' Any other command is ignored, and the function returns False in every case
+				' Any other command is ignored, and the function returns False for it
 				' because no value is assigned.
 				Call LoadResults()
+				Return True
 			End If
 
 		End Function
