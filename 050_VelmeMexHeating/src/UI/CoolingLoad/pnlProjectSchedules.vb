@@ -233,7 +233,7 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
     End Sub
 
     Private Sub AutoSizeColumns()
-        GridSchedules.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None, True)
+        GridSchedules.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.AllRowsInBand, True)
     End Sub
 
     Private Sub ExportToExcel()
@@ -420,7 +420,7 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
         If btn.Name.ToLowerInvariant = "vdsaveas" Then
             ' The suggested file name is built from the project code and the focused schedule's
             ' name, with characters invalid in file names removed.
-            Dim s As String = $"{project.Code}, {FocusedSchedule.Name}"
+            Dim s As String = $"{project.Code}, {FocusedSchedule?.Name}"
             s = FileSystem.RemoveBadCharactersFromFileName(s)
             ToolsHandler.VDrawToolAction(btn.Name, d, s)
         Else
