@@ -135,7 +135,7 @@ Public Class pnlViewCoolingLoadProfiles
         Action("columnautofit", Nothing)
 
         'Update the peak load time
-        Label2.Font = New Drawing.Font(Label2.Font, FontStyle.Bold)
+        If Not Label2.Font.Bold Then Label2.Font = New Drawing.Font(Label2.Font, FontStyle.Bold)
         Label2.BackColor = BackcolorAccordingToLoadType(loadType)
         ' The label uses the same colour as the highlighted cells, so the peak reads alike in both
         ' places.
@@ -220,8 +220,8 @@ Public Class pnlViewCoolingLoadProfiles
     End Sub
 
     Private Sub AutoSizeColumns()
-        GridLoadProfiles.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None, True)
-        GridZonePeakAnalysis.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None, True)
+        GridLoadProfiles.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.AllRowsInBand, True)
+        GridZonePeakAnalysis.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.AllRowsInBand, True)
     End Sub
     Private Sub ExportToExcel()
         Dim grids As List(Of UltraGrid) = New List(Of UltraGrid) From {GridLoadProfiles, GridZonePeakAnalysis}
