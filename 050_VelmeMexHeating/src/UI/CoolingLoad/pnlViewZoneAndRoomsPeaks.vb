@@ -138,7 +138,7 @@ Public Class pnlViewZoneAndRoomsPeaks
     End Sub
 
     Private Sub AutoSizeColumns()
-        GridRoomPeaks.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None, True)
+        GridRoomPeaks.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.AllRowsInBand, True)
     End Sub
 
 
