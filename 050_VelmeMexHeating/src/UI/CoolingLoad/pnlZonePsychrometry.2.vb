@@ -396,7 +396,7 @@ Partial Public Class pnlZonePsychrometry
 
             ' Sensible outdoor-air load from the flow in m3/s and the outdoor to room difference;
             ' positive when outdoor air is warmer.
-            Return 1.23 * (0.472 * nVoa_M3s) * (nOADB - nRMDB)
+            Return 1.23 * (1000.0# * nVoa_M3s) * (nOADB - nRMDB)
             ' Σαν Sensible Heat (αισθητη) 
         End Get
     End Property
@@ -406,7 +406,7 @@ Partial Public Class pnlZonePsychrometry
             Dim nVoa_M3s As Double = UnitConverter.Convert(nVoa, activeProject.Units.Unit_AirFlowRate, Units.m3_s)
             ' Latent counterpart using the humidity ratio difference; negative when outdoor air is
             ' drier than the room.
-            Return Psychrometry.H_LatentHeatOfWater * (0.472 * nVoa_M3s) * (nOAW - nRMW) / 1000.0#
+            Return Psychrometry.H_LatentHeatOfWater * (1000.0# * nVoa_M3s) * (nOAW - nRMW) / 1000.0#
             ' Σησ Latent Heat   λανθ.   g1 / cp
         End Get
     End Property
@@ -570,7 +570,9 @@ Partial Public Class pnlZonePsychrometry
 
             ' Bypass mixing between room air and the dew point. Example: BF 0.1, room 26, ADP 12
             ' gives 2.6 + 10.8 = 13.4.
-            Return nBPFactor * nRMDB + (1.0 - nBPFactor) * nADPDB
+            Dim nADP As Double = nADPDB
+            If nADP = -99 AndAlso activeFlat.PsychrometryData.IsReheatCoil Then nADP = nADPDB_afterReheat
+            Return nBPFactor * nRMDB + (1.0 - nBPFactor) * nADP
 
 
         End Get
@@ -639,6 +641,7 @@ Partial Public Class pnlZonePsychrometry
             Dim nADPW_Value As Double = 0
             ' Runs the whole dew point search again just to obtain its humidity output.
             Dim nADPDB As Double = ApparatusDewPoint(nRMDB, nRMRH, SHF, nADPW_Value)
+            If nADPDB = -99 AndAlso activeFlat.PsychrometryData.IsReheatCoil Then ApparatusDewPoint(nRMDB, nRMRH, SHF_AfterReheat, nADPW_Value)
             Return nADPW_Value
         End Get
     End Property
@@ -687,10 +690,10 @@ Partial Public Class pnlZonePsychrometry
             nConstaOneCoolingCoil = activeFlat.PsychrometryData.RSH_Watt
 
             ' Supply flow from the room sensible load and the room to supply difference. Example:
-            ' 1230 W with 26 and 16 gives 1230 / (1.23 * 10) = 100 before conversion. Equal room
+            ' 1230 W with 26 and 16 gives 1230 / (1.23 * 10) = 100 L/s, or 0.1 m3/s before conversion. Equal room
             ' and supply temperatures make the Double division give Infinity or NaN, not an
             ' exception.
-            nVcTemp = nConstaOneCoolingCoil / (1.23 * (nRMDB - nSADB))
+            nVcTemp = nConstaOneCoolingCoil / (1.23 * (nRMDB - nSADB)) / 1000.0#
 
             Return UnitConverter.Convert(nVcTemp, Units.m3_s, activeProject.Units.Unit_AirFlowRate)
         End Get
