@@ -378,8 +378,10 @@ Public Class frmEditVisibility
       If n.Tag Is Nothing Then
       ElseIf TypeOf n.Tag Is Piping.Elements.RiserColumn Then
         DirectCast(n.Tag, Piping.Elements.RiserColumn).Visible3D = n.CheckedState = CheckState.Checked
-      ElseIf TypeOf n.Tag Is Heating.Elements.PipeRoute Then
-        DirectCast(n.Tag, Heating.Elements.PipeRoute).Visible3D = n.CheckedState = CheckState.Checked
+      ElseIf TypeOf n.Tag Is Piping.Elements.PipeRoute Then
+        DirectCast(n.Tag, Piping.Elements.PipeRoute).Visible3D = n.CheckedState = CheckState.Checked
+      ElseIf TypeOf n.Tag Is Architectural.Elements.Room Then
+        DirectCast(n.Tag, Architectural.Elements.Room).Visible3D = n.CheckedState = CheckState.Checked
       ElseIf TypeOf n.Tag Is Architectural.Elements.Element Then
         DirectCast(n.Tag, Architectural.Elements.Element).Visible2D = n.CheckedState = CheckState.Checked
       End If
