@@ -46,7 +46,7 @@ Public Class frmRadiatorSelectPercent
         ' Select Case True runs the first case whose condition is True. Each option covers values
         ' up to the next one, e.g. 9.5 selects 8%.
         Select Case selectstatement
-            Case RadiatorPercent = 0 And RadiatorPercent < 1
+            Case RadiatorPercent >= 0 And RadiatorPercent < 1
                 Me.opt0.Checked = True
             Case RadiatorPercent >= 1 And RadiatorPercent < 4
                 Me.opt1.Checked = True
