@@ -245,6 +245,7 @@ Public Class pnlFloorHeatingSettings
             ' Refreshes the bound line-type combos to show the value just set.
             _xControls.Update("")
         End If
+        vdD.Dispose()
     End Sub
 
 End Class
