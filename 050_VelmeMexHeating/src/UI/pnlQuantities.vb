@@ -142,7 +142,7 @@ Namespace UI
     End Sub
 
     Private Sub AutoSizeColumns()
-      GridLOM.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.None, True)
+      GridLOM.DisplayLayout.PerformAutoResizeColumns(False, Infragistics.Win.UltraWinGrid.PerformAutoSizeType.VisibleRows, True)
     End Sub
 
     Private Sub ExportToExcel()
