@@ -410,7 +410,7 @@ Public Class UserSurface
 	End Function
 	Public Function SumLPsiCoef() As Double
 		Dim coef As Double
-		coef = coef
+		coef = 1
 		Dim uTB As ExtendedList(Of UserThermalBridge) = Me.Room.UserThermalBridges.GetItems(Function(item As UserThermalBridge) (item.Opening Is Me), "", System.ComponentModel.ListSortDirection.Ascending)
 		Dim tempSum As Double = 0
 		For Each uthb As UserThermalBridge In uTB
