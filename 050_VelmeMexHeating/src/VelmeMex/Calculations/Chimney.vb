@@ -244,6 +244,7 @@ Public Class Chimney
             row("Rgas_j") = 0        'Universal gas constant of the individual sections [J/kgK]
             row("cp_j") = 0          'Isobaric heat capacity of the combustion product of the individual sections [J/kgK] 
             row("sigma_CO2_j") = 0   'Concentration of CO2 of the individual sections [%]
+            row("sigma_H2O_j") = 0   'Concentration of H2O of the individual sections [%]
             row("m_j") = 0           'Mass flow of smoke gases of the individual sections [g/s]
             row("dm_j") = 0          'dm - Density of combustion product [kg/m3] of the individual sections
             row("wm_j") = 0          'wm - Combustion product speed [m/s] of the individual sections
@@ -280,7 +281,7 @@ Public Class Chimney
                 Case ApparatusOutput.Nominal
                     pB = CSng(row("Q"))
                 Case ApparatusOutput.Lowest
-                    pB = CSng(row("Q_min"))
+                    pB = QWMin
                     thita_W = thita_WMin
                 Case Else
                     pB = 0
@@ -373,7 +374,7 @@ Public Class Chimney
             Dim DpB_EN13384 As Single
             ' With a base-10 logarithm both formulas give 30 Pa at Qn = 100, so the switch between
             ' them is continuous.
-            If Qn <= 100 Then DpB_EN13384 = 15 * Math.Util.Log10(Qn) 'Table B2 of EN13384, 10 and 20 with interpolation. Unit is [Pa]
+            If Qn > 0 And Qn <= 100 Then DpB_EN13384 = 15 * Math.Util.Log10(Qn) 'Table B2 of EN13384, 10 and 20 with interpolation. Unit is [Pa]
             If Qn > 0 And Qn > 100 Then DpB_EN13384 = (-47 + 38.5 * Math.Util.Log10(Qn)) 'Table B2 of EN13384, 10 and 20 with interpolation. Unit is [Pa]
             Dim DpB_Selected As Single
             If CType(row("pW_MODE"), CalculationMode) = CalculationMode.OldType Then
@@ -408,8 +409,8 @@ Public Class Chimney
             row("alpha_aV") = aa_V
 
             'Intake manifold
-            Dim dm_V As Single                     'dm - density of combustion products [kg/m3]
-            Dim wm_V As Single                     'wm - Combustion product speed [m/s] 
+            Dim dm_V As Single = 0                 'dm - density of combustion products [kg/m3]
+            Dim wm_V As Single = 0                 'wm - Combustion product speed [m/s] 
             Dim lamda_A_V As Single                'lamda - Coefficient of thermal conductivity [W/mK] 
             Dim eta_A_V As Single                  'eta - Dynamic viscosity [kg / ms] 
             Dim Reynolds_V As Single              'Re_D - Renoldsovo specific number [-] as a function of the mass velocity [kg | / m ^ 2 s] (at internal diameter)
@@ -526,6 +527,7 @@ Public Class Chimney
                 row("Rgas_j") = Rgas_Sum_After
                 row("cp_j") = cp_j
                 row("sigma_CO2_j") = sigma_Sum_CO2_Sum_After
+                row("sigma_H2O_j") = sigma_Sum_H2O_Sum_After
                 row("m_j") = m_Sum_After
                 ' The inlet is passed in °C because ThermodynamicCalculations adds 273 itself. The
                 ' chimney's own Dh, Dha, A, U, r and wall resistance apply to every section.
@@ -563,7 +565,7 @@ Public Class Chimney
                 Dim PZE_j As Single = DpB_Selected + PF_V + DpB       'Pressure from natural proceeds of combustion gases - THIS IS PREDESIGN PRESSURE OF A SECTION, not whole chimney
                 ' wL and thita are overwritten on every row with flow. The chimney row stores the
                 ' last such row's values as pD and thita_p.
-                wL = PL / 100 * (100 / (1 + 57 / CO_PPm_Factor) + 1.1)
+                wL = PL / 100 * (100 / (1 + T_g_S_Factor / CO_PPm_Factor) + 1.1)
                 thita = ((4077.9 / (23.6448 - System.Math.Log(wL))) - 236.67)
                 row("PH_V") = PH_V
                 row("PH_j") = PH_j
@@ -599,10 +601,10 @@ Public Class Chimney
             PG_j = dm_jb / 2 * wm_jb ^ 2 - dm_j / 2 * wm_j ^ 2
             PR_j = PR_j + PG_j
             dataview(rowIndex)("PR_j") = PR_j
+            sumPH_j = 0
             For j = 0 To dataview.Count - 1
                 PH_j = CSng(dataview(j)("PH_j"))
-                PR_j = CSng(dataview(j)("PR_j"))
-                sumPH_j += PH_j - PR_j
+                sumPH_j += PH_j - CSng(dataview(j)("PR_j"))
             Next
             ' Wind pressure is subtracted from the accumulated draught.
             Pz = -pWind + sumPH_j
@@ -691,8 +693,8 @@ Public Class Chimney
         ai = lamda * Nu / dh '[W/m2K] Coefficient of heat transfer
         ' k counts half the wall resistance and kb all of it. That makes kb the smaller, and the
         ' primed temperatures the warmer.
-        k = 1 / ((1 / ai) + 0.5F * (lamda_reverse + dh / (Dha * 8))) '[W/m2K] Coefficient of heat transfer
-        kb = 1 / ((1 / ai) + (lamda_reverse + dh / (Dha * 8))) '[W/m2K] Coefficient of heat transfer
+        k = 1 / ((1 / ai) + 0.5F * (lamda_reverse + dh / (Dha * aa))) '[W/m2K] Coefficient of heat transfer
+        kb = 1 / ((1 / ai) + (lamda_reverse + dh / (Dha * aa))) '[W/m2K] Coefficient of heat transfer
         ' Callers pass only m > 0. Otherwise kappa and kappab keep whatever their ByRef arguments
         ' held.
         If m * cp > 0 Then
