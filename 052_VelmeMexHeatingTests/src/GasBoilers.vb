@@ -81,12 +81,12 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         ''"0,07500;0,05275;0,97000 0,07500;0,05275;0,82000"
         Dim e = pipe.Polyline.ToString
         Dim ss = e.Split(" "c)
-        Dim z = ss(1) & " " & ss(2)
+        Dim z = String.Join(" ", ss.Skip(1))
         Dim s = Polyline.FromString(polylineString)
         Dim st = s.ToString
-        ' Points are compared in 3D with a tolerance of 0.1, so small rounding in the computed
+        ' Points are compared in 3D with a tolerance of 0.001, so small rounding in the computed
         ' route does not fail the test.
-        Assert.IsTrue(pipe.Polyline.Equals3D(Polyline.FromString(polylineString), 0.1))
+        Assert.IsTrue(pipe.Polyline.Equals3D(Polyline.FromString(polylineString), 0.001))
     End Sub
 
 #End Region
