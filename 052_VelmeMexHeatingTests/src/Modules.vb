@@ -53,7 +53,7 @@ Public Class Modules
     ' are licensed.
     Using Licensing.ModuleMock.WithNoModules()
       Dim prjh2 As New HeatingProject("WithoutDuctedFanCoils", "")
-      Assert.IsNotNull(prjh.PipeSettings.DefaultFlexibleAluminiumDuctPipingSystem)
+      Assert.IsNotNull(prjh2.PipeSettings.DefaultFlexibleAluminiumDuctPipingSystem)
     End Using
   End Sub
 
