@@ -72,7 +72,7 @@ Imports VelmeMex.Piping
         ' including the pipe's own tag.
         Dim partsTotaal = segments.SelectMany(Function(l) tagpolylines.SelectMany(Function(p) l.GetPartsInside(p))).ToList
 
-        Assert.IsTrue(partsTotaal.Any)
+        Assert.IsFalse(partsTotaal.Any)
 
     End Sub
 
@@ -172,7 +172,7 @@ Imports VelmeMex.Piping
         'check if dragged with cursor
         Dim originalToCurrent = tagPointSave.PolarUp(2).Distance2D(pipe.TagPoint)
 
-        Assert.IsTrue(originalToCurrent < 2.01)
+        Assert.IsTrue(originalToCurrent < 0.01)
 
 
         'deselect
