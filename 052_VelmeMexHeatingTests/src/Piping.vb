@@ -291,7 +291,7 @@ Imports VectorDraw.Professional.vdObjects
         Architectural.Tests.Abbreviations.Click(cooledSegment.MidPoint.PolarDown(1))
         ' The return bypass ends to the right, the mirror of the supply bypass.
         Architectural.Tests.Abbreviations.Click(cooledSegment.MidPoint.PolarRight(1))
-        Architectural.Tests.Abbreviations.AssertElementNames("MNF1, RAD1, F1, P1, F2, P3, F3, P4, F4, P6, F5, P7, F6, P8, F7, P9, F8, P10, P11, F9, P11, F10, P12, F11, P13, F12, P14, P15")
+        Architectural.Tests.Abbreviations.AssertElementNames("MNF1, RAD1, F1, P1, F2, P3, F3, P4, F4, P6, F5, P7, F6, P8, F7, P9, F8, P10, P11, F9, P12, F10, P13, F11, P14, F12, P15, P16")
     End Sub
 
     <TestMethod> Public Sub ElevatePipe()
