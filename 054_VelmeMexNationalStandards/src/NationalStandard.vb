@@ -103,7 +103,7 @@ Public Class NationalStandard
             ' next zone only if ClimateZones is kept in ascending SortNo order. For example, with
             ' zones ordered 1, 2, 3, 4, a site in zone 2 at altitude 600 gets zone 3. A site
             ' already in the highest SortNo keeps its zone.
-            If location.Altitude > 500 Then
+            If EffectiveClimateZoneOfLocation IsNot Nothing AndAlso location.Altitude > 500 Then
                 Dim altitudeClimateZone As ClimateZone = (From cz In Me.ClimateZones
                                                           Where cz.SortNo > EffectiveClimateZoneOfLocation.SortNo
                                                           Select cz).FirstOrDefault
