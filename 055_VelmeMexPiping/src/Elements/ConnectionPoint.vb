@@ -540,10 +540,10 @@ Namespace Elements
         Public Sub AddElevation(elevation As Double, Optional setRefPoints As Boolean = True)
             Me.Z += elevation
 
-            If RefSupplyPoint IsNot Nothing Then
+            If setRefPoints AndAlso RefSupplyPoint IsNot Nothing Then
                 RefSupplyPoint.Z += elevation
             End If
-            If RefReturnPoint IsNot Nothing Then
+            If setRefPoints AndAlso RefReturnPoint IsNot Nothing Then
                 RefReturnPoint.Z += elevation
             End If
         End Sub
