@@ -217,9 +217,9 @@ Namespace Elements
             'Balancing Valve Turns
             If Me.ManifoldType = TypeOfManifold.ApartmentManifold Then 'only for Apartment Manifolds 
                 For Each pr As PipeRoute In OutgoingPipeRoutes
-                    ' The flow is converted to the building's water flow rate unit and multiplied
-                    ' by 1000 before the valve lookup. For example, 0.25 becomes 250.
-                    Dim G As Double = Me.Building.Units.Convert(pr.G, Units.Measures.WaterFlowRate)
+                    ' The flow is converted from m^3/s to m^3/h and multiplied by 1000 before the
+                    ' valve lookup. For example, 0.25 becomes 250.
+                    Dim G As Double = pr.G * 3600.0 'm^3/h
                     Dim Gl_m3_h As Double = G * 1000.0
 
                     ' PD_s is the extra drop this route's valve must add so its total reaches
@@ -525,15 +525,16 @@ Namespace Elements
                 Return DirectCast(_ModelTable.Obj, ManifoldTable)
             End Get
             Set(value As ManifoldTable)
-                ' This writes _Model directly, so the accessory lists are not resized here.
-                ' Resizing happens only through the Model and IsSplitterElement setters,
-                ' Initialize, and the sanitary branch of UpdateGeometry.
+                ' This writes _Model directly and then resizes the accessory lists. Resizing
+                ' also happens through the Model and IsSplitterElement setters, Initialize,
+                ' and the sanitary branch of UpdateGeometry.
                 _ModelTable.Obj = value
                 If value Is Nothing OrElse value.Models.Count = 0 Then
                     _Model.Obj = Nothing
                 Else
                     _Model.Obj = value.Models(0)
                 End If
+                AddOrRemoveAccessoriesList()
             End Set
         End Property
 
@@ -1408,7 +1409,7 @@ Namespace Elements
             ' The sanitary branch resizes the lists first, because the number of missing hot ports
             ' changes how many secondary lists are needed.
             Me._BoundingBox = New Box(Me.PolyLine)
-            If Me._Model Is Nothing Then Return
+            If Me.Model Is Nothing Then Return
             If IsSanitary Then
                 AddOrRemoveAccessoriesList()
                 InitializePipeLinksSanitary() 'Leave right after the 'Me.AddOrRemoveAccessoriesList()' command
