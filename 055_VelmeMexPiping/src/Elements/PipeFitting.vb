@@ -564,9 +564,9 @@ Namespace Elements
                             newFitting.DetailSizing = Sizing.ByUser
                             newFitting.Model = fitting
                             If actionMaintainPipeDirection Then
-                                pAccessories.Add(newFitting)
-                            Else
                                 pAccessories.Insert(0, newFitting)
+                            Else
+                                pAccessories.Add(newFitting)
                             End If
                             found = True
                             Exit For
@@ -593,7 +593,9 @@ Namespace Elements
                             a0 = positions(0).GetAngle(Me.Point)
                             a1 = Me.Point.GetAngle(positions(1))
                             diff = Geometry.Angle.RToD(Geometry.Angle.NormalizeAnglePi(a0 - a1), False)
-                            If diff >= 100 Then diff -= 100
+                            ' NormalizeAnglePi folds into [0, 180), so a turn to the other side comes
+                            ' out as 180 minus the turn: 135 is a 45-degree turn.
+                            If diff > 90 Then diff = 180 - diff
                             Return diff
                         Else
                             Return 0
