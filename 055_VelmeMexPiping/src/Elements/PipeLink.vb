@@ -232,7 +232,9 @@ Namespace Elements
       End Get
 
       Set(ByVal value As PipeLink)
+        If _pair IsNot Nothing AndAlso _pair IsNot value Then _pair._pair = Nothing
         If value IsNot Nothing Then
+          If value._pair IsNot Nothing AndAlso value._pair IsNot Me Then value._pair._pair = Nothing
           ' Keeps the link two-way by also setting the back-reference on the new partner.
           value._pair = Me
         Else
@@ -309,7 +311,7 @@ Namespace Elements
 
         Dim dist As Double
         If IPipeConnectableWithAccessories IsNot Nothing Then
-          dist = pipeConnectionPoint.Distance3D(Accessories.LastUnpluggedPort.Point)
+          dist = pipeConnectionPoint.Distance3D(LastUnpluggedPort.Point)
         Else
           dist = pipeConnectionPoint.Distance3D(PortOnElement.Point)
         End If
@@ -338,7 +340,7 @@ Namespace Elements
             If dist_tocka < minDist Then Return Nothing
           Next
         Else
-          For Each port In IPipeConnectableWithAccessories.GetConnectionPortsOnModel()
+          For Each port In IPipeConnectable.PipeLinks.Select(Function(l) l.PortOnElement)
             Dim dist_tocka As Double = connectionPoint.Distance3D(port.Point)
             If dist_tocka < minDist Then Return Nothing
           Next
@@ -419,7 +421,7 @@ Namespace Elements
         If IPipeConnectableWithAccessories IsNot Nothing Then
           ' For elements that can carry accessories, the connection point is the open end of the
           ' accessory chain, not the element port.
-          Return Accessories.LastUnpluggedPort.Point
+          Return LastUnpluggedPort.Point
         Else
           Return PortOnElement.Point
         End If
@@ -432,6 +434,7 @@ Namespace Elements
     ''' <remarks></remarks>
     Public ReadOnly Property Description() As String
       Get
+        If FinalPort Is Nothing Then Return Element.Name
         Return String.Format("{0} {1} {2}", Element.Name, FinalPort.FlowDirection, FinalPort.PipeFluid)
       End Get
     End Property
@@ -467,6 +470,7 @@ Namespace Elements
     Public Sub RemovePreviousReducers()
       If _pipe Is Nothing OrElse Element Is Nothing Then Exit Sub
       If LastUnpluggedPort Is Nothing Then Exit Sub
+      If Accessories Is Nothing Then Exit Sub
 
       ' Removes every reducer that was inserted automatically. A user-created reducer is removed
       ' only when it is the last item in the chain.
@@ -490,6 +494,7 @@ Namespace Elements
 
       If _pipe Is Nothing OrElse Element Is Nothing Then Exit Sub
       If LastUnpluggedPort Is Nothing Then Exit Sub
+      If Accessories Is Nothing Then Exit Sub
 
       Dim u As Units = _pipe.Project.Units
 
@@ -640,7 +645,7 @@ Namespace Elements
         Dim Familija As PipeAccessoryTable = _Sistem.FittingFamily(FittingType)
 
         ' When the system has no family for the chosen type, nothing is inserted.
-        If Familija IsNot Nothing Then
+        If Familija IsNot Nothing AndAlso Accessories IsNot Nothing Then
           Dim newAcc As New VelmeMex.Piping.Products.ElementAccessories.PipeAccessory(_pipe.Project, Familija, False)
           newAcc.InvertDirection = iOkrenutiAdapter
           ' Marked as automatic so RemovePreviousAdapters removes it on the next update.
@@ -658,7 +663,7 @@ Namespace Elements
       Get
         ' Gives "Element.Port" when there is no pipe and "Element.Port.Pipe" when there is one.
         ' The debugger display shows this value.
-        Dim result = String.Format("{0}.{1}", Element.Name, PortOnElement.Name)
+        Dim result = String.Format("{0}.{1}", If(Element Is Nothing, String.Empty, Element.Name), PortOnElement.Name)
         If _pipe Is Nothing Then
           Return result
         End If
