@@ -123,11 +123,13 @@ Namespace Elements
 
         Private Function GetOnlyTheHalvesOfPipeLinkPairs(status As ConnectionPoint.Status) As IEnumerable(Of PipeLink)
             Dim links = GetPipeLinksWithPairs(status).ToList
-            Dim allFluids = links.Select(Function(pl) pl.PortOnElement.PipeFluid).Distinct.ToList
-            ' Keeps only links whose element-port fluid matches the first distinct fluid found, so
-            ' each pair shows up once when its two partners carry different fluids. With no paired
-            ' links the lambda never runs, so allFluids(0) is never read on an empty list.
-            Return links.Where(Function(pl) pl.PortOnElement.PipeFluid = allFluids(0))
+            Dim halves As New List(Of PipeLink)
+            ' Keeps a link only when its partner has not been kept already, so each pair shows up
+            ' once whatever fluids the pairs carry.
+            For Each pl In links
+                If Not halves.Contains(pl.Pair) Then halves.Add(pl)
+            Next
+            Return halves
         End Function
 
         Private Function GetPipeLinksWithPairs(status As ConnectionPoint.Status) As IEnumerable(Of PipeLink)
