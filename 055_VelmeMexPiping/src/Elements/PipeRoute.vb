@@ -434,7 +434,7 @@ Namespace Elements
         Dim oldModel As PipeModel = CType(_Model.Obj, PipeModel)
         ' Only a change from one model to another with a different guid flags a resketch. A first
         ' assignment, or a different instance with the same guid, does not.
-        If oldModel IsNot Nothing AndAlso value.guid.ToString <> oldModel.guid.ToString Then
+        If oldModel IsNot Nothing AndAlso value IsNot Nothing AndAlso value.guid.ToString <> oldModel.guid.ToString Then
           NeedsResketch = True
         End If
         _Model.Obj = value
