@@ -386,7 +386,7 @@ Public Class Pump
     ''' operating point is recomputed.
     ''' </summary>
     Public Sub SizeModel()
-        If ModelSizing = Sizing.ByUser Then
+        If ModelSizing = Sizing.ByUser OrElse ModelTable Is Nothing Then
             FindPointOnCharacteristicCurve()
             Return
         End If
@@ -586,7 +586,7 @@ Public Class Pump
     End Property
     ''' <summary>
     ''' Returned in degrees. The inlet's last segment gives the direction. If there is no inlet, the
-    ''' outlet's first segment is inverted so that it points the same way along the flow.
+    ''' outlet's first segment is used, which already points the same way along the flow.
     ''' </summary>
     Public ReadOnly Property Angle As Double
         Get
@@ -597,7 +597,7 @@ Public Class Pump
             If Me.InletConnectedPipe IsNot Nothing Then
                 s = Me.InletConnectedPipe.Polyline.LastSegment
             ElseIf Me.OutletConnectedPipe IsNot Nothing Then
-                s = Me.OutletConnectedPipe.Polyline.FirstSegment.GetInverted()
+                s = Me.OutletConnectedPipe.Polyline.FirstSegment
             Else
                 Return 0
             End If
@@ -865,9 +865,10 @@ Public Class Pump
 
             Dim unitG = UnitConverter.GetUnitDescription(Building.Units.Unit_WaterFlowRate, False)
             Dim unitHP = UnitConverter.GetUnitDescription(Building.Units.Unit_WaterPressureDrop, False)
+            Dim legendSketch As New Sketch(Me)
 
             'Object Info
-            objSketch.Figures.AddRange(CommonSketches.GetLegendFigures(Document,
+            legendSketch.Figures.AddRange(CommonSketches.GetLegendFigures(Document,
                                                                        LegendPoint, Name, New List(Of String) From {ModelName, _
                                                         String.Format("G/Ge={0:N2}/{1:N2} {2}", G, Ge, unitG), _
                                                         String.Format("Gmin={0:N2} {1}", Gmin, unitG), _
@@ -876,10 +877,11 @@ Public Class Pump
                                                                        LegendTextHeight, LegendWidth,
                                                                        VelmeMex.Geometry.Angle.DToR(LegendAngle, False), col, False))
 
-            objSketch.Figures.AddRange(Sketcher2D.GetConnectionLineFigs(Document, ElementBoundingBox, LegendBoundingBox, col))
+            legendSketch.Figures.AddRange(Sketcher2D.GetConnectionLineFigs(Document, ElementBoundingBox, LegendBoundingBox, col))
             ' Legend figures get draw order "018", replacing any order set on them. The symbol
             ' uses "012" and the debug box uses "099".
-            Sketcher2D.SetDrawOrder(objSketch.Figures, "018", Sketcher2D.SetDrawOrderMethod.Replace)
+            Sketcher2D.SetDrawOrder(legendSketch.Figures, "018", Sketcher2D.SetDrawOrderMethod.Replace)
+            objSketch.Figures.AddRange(legendSketch.Figures)
 
         End If
 
