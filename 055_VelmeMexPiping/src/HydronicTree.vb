@@ -450,8 +450,9 @@ Public MustInherit Class HydronicTree
                 If _PRsExamined.Contains(pr) OrElse _ElementsAdded.Contains(pr.ToElement) AndAlso Domain = Domain.Cooling Then
                     ' This is an ERROR in DesignData: A riser column contains error and the generated hydronic tree contains loop(s) 
 
-                    DCW_DebugPrintList.Add($"   --> ERROR : _PRsExamined.Contains(pr={pr.Name})")
-                    DCW_DebugPrintList.Add($"   --> ERROR : Loop detected at CurrentNode={ParentNode.Payload.Element.Name}:{vbCrLf} '{pr.Name}")
+                    Dim loopLog As List(Of String) = If(pipefluid = PipeRunningFluid.DomesticColdWater, DCW_DebugPrintList, If(pipefluid = PipeRunningFluid.DomesticHotWater, DHW_DebugPrintList, DebugPrintList))
+                    loopLog.Add($"   --> ERROR : _PRsExamined.Contains(pr={pr.Name})")
+                    loopLog.Add($"   --> ERROR : Loop detected at CurrentNode={ParentNode.Payload.Element.Name}:{vbCrLf} '{pr.Name}")
 
                     Continue For
                 End If
