@@ -610,6 +610,7 @@ Public Class PipingSystem
                             Case Types.CopperPipe_Soldered : Return Products.ModelConnection.Connections.Solder_Connection
                             Case Types.PPRPipe_Welded : Return Products.ModelConnection.Connections.Weld_Connection
                             Case Types.SteelPipe_Threaded : Return Products.ModelConnection.Connections.Thread_Connection
+                            Case Types.PolypropylenePipe_Push_Fit_Plumbing : Return Products.ModelConnection.Connections.Push_Fit
                             Case Else : Return Products.ModelConnection.Connections.None
                         End Select
                     End If
@@ -824,8 +825,8 @@ Public Class PipingSystem
 
 
     ''' <summary>
-    ''' This check looks only at the tube type, not at CompatibleFittingTypes. Drainage has an empty
-    ''' case, so it returns False for every fitting type. Rigid and air-duct systems accept every
+    ''' This check looks only at the tube type, not at CompatibleFittingTypes. Drainage accepts
+    ''' only the drainage fitting types. Rigid and air-duct systems accept every
     ''' type except the two compression fittings, XL and drainage types included. Flexible systems
     ''' accept only those two.
     ''' </summary>
@@ -833,6 +834,7 @@ Public Class PipingSystem
 
         Select Case PipeTypeFromSystemType(systemType)
             Case Piping.Products.PipeTable.tubeType.Drainage
+                If Array.IndexOf({FittingTypes.Coupling, FittingTypes.StopEnd, FittingTypes.Reducer, FittingTypes.Elbow105ForDrainage, FittingTypes.Elbow120ForDrainage, FittingTypes.Elbow135, FittingTypes.Elbow157ForDrainage, FittingTypes.Elbow87ForDrainage, FittingTypes.Taf135ForDrainage, FittingTypes.Taf157ForDrainage, FittingTypes.Taf87ForDrainage, FittingTypes.Cross67ForDrainage, FittingTypes.Cross67CornerForDrainage}, fitType) > -1 Then Return True
             Case Piping.Products.PipeTable.tubeType.Flexible
                 If Array.IndexOf({FittingTypes.CompressionFemaleThread, FittingTypes.CompressionMaleThread}, fitType) > -1 Then Return True
             Case Else
