@@ -421,7 +421,7 @@ Public Class PipeAccessoryCollection
             ' error and its "Model" property error.
             PipeAccessory.SetError(PropName)
             PipeAccessory.SetPropertyError("Model", PropName)
-            errCount += errInlet.Count
+            errCount += errInlet.Count + errOutlet.Count
             lastPortModel = PipeAccessory.OutletConnectionPort().ModelConnection
         Next
         If errCount > 0 Then SetError(local("Err_Total", errCount.ToString()))
