@@ -294,7 +294,9 @@ Public Class ManifoldModel : Inherits Model
                 End If
 
                 If NoOfHeaders = ManifoldNoOfHeaders.Both Or NoOfHeaders = ManifoldNoOfHeaders.OneForColdWater Then
-                    Dim l1 As New Geometry.Line(pHead_5, pHead_5.PolarRight(1), "")
+                    Dim l1 As Geometry.Line = If(IsSanitary,
+                                                 New Geometry.Line(pHead_5, pHead_5.PolarLeft(1), ""),
+                                                 New Geometry.Line(pHead_5, pHead_5.PolarRight(1), ""))
                     PR1 = New ConnectionPort(l1, Me.Port1,
                                 outStyle, connectionType, outPort, ArrowOutletColor,
                                 "PR2", P1, Nothing)
@@ -333,7 +335,7 @@ Public Class ManifoldModel : Inherits Model
             ' return downward.
             Case CustomManifoldPrimaryPortPosition.HeaderMiddleAlong
                 Dim ptInletArrow As New Geometry.Point(pHead_0.X, pHead_0.Y, pHead_0.Z + 1, -1, -1)
-                Dim ptOutletArrow As New Geometry.Point(pHead_0.X, pHead_0.Y, pHead_0.Z - 1, -1, -1)
+                Dim ptOutletArrow As New Geometry.Point(pHead_6.X, pHead_6.Y, pHead_6.Z - 1, -1, -1)
 
                 If NoOfHeaders = ManifoldNoOfHeaders.Both Or NoOfHeaders = ManifoldNoOfHeaders.OneForHotWater Then
                     Dim l3 As New Geometry.Line(pHead_0, ptInletArrow, "")
@@ -986,9 +988,11 @@ Public Class ManifoldModel : Inherits Model
         ' their fluid.
         For Each pp In PrimaryConnectionPorts(lengthUnit, 0, ManifoldNoOfHeaders.Both, IsSanitary:=IsSanitary)
             Dim PrHead As Boolean = False
-            If (NoOfHeaders = ManifoldNoOfHeaders.Both Or NoOfHeaders = ManifoldNoOfHeaders.OneForHotWater) AndAlso pp.PipeFluid = PipeRunningFluid.DomesticHotWater Then
+            If (NoOfHeaders = ManifoldNoOfHeaders.Both Or NoOfHeaders = ManifoldNoOfHeaders.OneForHotWater) AndAlso
+                (pp.PipeFluid = PipeRunningFluid.DomesticHotWater OrElse pp.PipeFluid = PipeRunningFluid.HeatingWaterSupply) Then
                 PrHead = True
-            ElseIf (NoOfHeaders = ManifoldNoOfHeaders.Both Or NoOfHeaders = ManifoldNoOfHeaders.OneForColdWater) AndAlso pp.PipeFluid = PipeRunningFluid.DomesticColdWater Then
+            ElseIf (NoOfHeaders = ManifoldNoOfHeaders.Both Or NoOfHeaders = ManifoldNoOfHeaders.OneForColdWater) AndAlso
+                (pp.PipeFluid = PipeRunningFluid.DomesticColdWater OrElse pp.PipeFluid = PipeRunningFluid.HeatingWaterReturn) Then
                 PrHead = True
             End If
             If PrHead Then
@@ -1071,7 +1075,7 @@ Public Class ManifoldModel : Inherits Model
         ' Example: L0_tot 0.2, L10 0.05 and L2 0.038 give a box 0.2 wide and 0.088 high.
         Dim w1 As Double = Me.L10 + L2
 
-        Dim bp As New Geometry.Point(w0 / 2, w1 / 2, 0)
+        Dim bp As New Geometry.Point(w0 / 2, 0, 0)
         Return Geometry.Box.FromCenter(bp, w0, w1)
     End Function
 
