@@ -147,7 +147,7 @@ Public Class ModelConnection
     Public Shared Function GetFreon_Pipe_OD(ByVal enm As FreonPipe_OD) As Double
         Dim D As Double = 0
         Select Case enm
-            Case FreonPipe_OD.OneInches_1_to_4
+            Case FreonPipe_OD.one_to_4
                 D = 9.52
             Case FreonPipe_OD.Three_to_8
                 D = 12.7
@@ -1081,14 +1081,20 @@ Public Class ModelConnection
     End Property
 
     ''' <summary>
-    ''' Maps a unit to the enum type of its size index. Units with no Return in their case, and
-    ''' units not listed, get FlangeDN.
+    ''' Maps a unit to the enum type of its size index. Units not listed get FlangeDN.
     ''' </summary>
     Public Shared Function GetEnumType(ByVal PortUnit As PipeDNViewUnits) As System.Type
         Select Case PortUnit
             Case PipeDNViewUnits.ISO_228
                 Return GetType(ISO_228)
             Case PipeDNViewUnits.American_Thread
+                Return GetType(ANSI_NPT)
+            Case PipeDNViewUnits.ISO_7
+                Return GetType(ISO_7)
+            Case PipeDNViewUnits.PP_PVC_U
+                Return GetType(PVC_U_OD)
+            Case PipeDNViewUnits.FreonPipe
+                Return GetType(FreonPipe_OD)
             Case PipeDNViewUnits.Cu_Steel_OD
                 Return GetType(Cu_OD)
             Case PipeDNViewUnits.Flange
@@ -1138,7 +1144,7 @@ Public Class ModelConnection
                 Dim values As Array
                 values = [Enum].GetValues(GetEnumType(TargetPipeDNUnit))
                 For Each value As Integer In values
-                    If (value > DN_Enum) OrElse Array.IndexOf(values, value) = (values.Length - 1) Then
+                    If (value > DN_Enum) OrElse value = Convert.ToInt32(values.GetValue(values.Length - 1)) Then
                         Return value
                     End If
                 Next
