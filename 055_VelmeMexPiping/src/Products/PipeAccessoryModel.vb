@@ -381,9 +381,9 @@ Namespace Products
                             sizeText &= " x " & Me.Port2.DNViewValue.ToString
                     End Select
 
-                    ' Port3 is appended only when the Ways name contains "THREE_WAY". A four-way
-                    ' name without it gets no Port3 entry.
-                    If PipeAccessoryTable.Ways.ToString.Contains("THREE_WAY") Then
+                    ' Port3 is appended when the Ways name contains "THREE_WAY" or "FOUR_WAY".
+                    If PipeAccessoryTable.Ways.ToString.Contains("THREE_WAY") Or _
+                        PipeAccessoryTable.Ways.ToString.Contains("FOUR_WAY") Then
                         Select Case Me.Port3.DNViewUnits
                             Case ModelConnection.PipeDNViewUnits.ISO_228, ModelConnection.PipeDNViewUnits.American_Thread, ModelConnection.PipeDNViewUnits.ISO_7
                                 sizeText &= " x " & Me.Port3.DNViewValue.ToString + Me.PipeAccessoryTable.ThreadType3.ToString.Substring(0, 1)
