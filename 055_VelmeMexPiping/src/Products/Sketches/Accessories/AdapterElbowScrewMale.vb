@@ -50,7 +50,7 @@ Namespace Products.Sketches.Accessories
                 P0 = New Point
 
                 P1 = P0.PolarUp(L1)
-                P2 = New Point(0, L1, L1)
+                P2 = New Point(0, L1, L2)
                 P3 = New Point(-Pipe1_OD / 2, 0, 0)
                 P4 = New Point(+Pipe1_OD / 2, 0, 0)
 
@@ -60,11 +60,11 @@ Namespace Products.Sketches.Accessories
                 V0 = New VelmeMex.Geometry.Line(P3, P4)
                 Beads.Add(V0.ToVdline(doc, myColor))
 
-                ' Moves the second cross line onto the centerline end P2 at (0, L1, L1).
+                ' Moves the second cross line onto the centerline end P2 at (0, L1, L2).
                 P3 = P3.PolarUp(L1)
-                P3.Z = L1
+                P3.Z = L2
                 P4 = P4.PolarUp(L1)
-                P4.Z = L1
+                P4.Z = L2
 
                 V0 = New VelmeMex.Geometry.Line(P3, P4)
                 Beads.Add(V0.ToVdline(doc, myColor))
