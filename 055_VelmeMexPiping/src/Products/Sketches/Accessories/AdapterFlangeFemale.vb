@@ -136,6 +136,8 @@ Namespace Products.Sketches.Accessories
 
                         If lAssemblyView Then
 
+                            PL = New Polyline(True, P0, P1, P2, P3, P4, P5)
+
                         Else
 
 
