@@ -39,12 +39,12 @@ Public Class AdapterUShapeScrewFemale
 
         Dim pipe2OD As Double = Pipe2_OD
 
-        ' Resolution 0 gives the simplified line drawing: a polyline L1 up Y then L1 along Z, with
+        ' Resolution 0 gives the simplified line drawing: a polyline L1 up Y then L2 along Z, with
         ' a tick of width Pipe1_OD across each end.
         If resolution = 0 Then
             Dim startPoint As Point = Point.Zero
             Dim extStart As New Point(startPoint.X, startPoint.Y + L1, startPoint.Z)
-            Dim partialEndLine As New Point(startPoint.X, startPoint.Y + L1, startPoint.Z + L1)
+            Dim partialEndLine As New Point(startPoint.X, startPoint.Y + L1, startPoint.Z + L2)
             Dim partialStart As New Point(startPoint.X - Pipe1_OD / 2, startPoint.Y, startPoint.Z)
             Dim partialEnd As New Point(startPoint.X + Pipe1_OD / 2, startPoint.Y, startPoint.Z)
 
@@ -59,11 +59,11 @@ Public Class AdapterUShapeScrewFemale
             figures.Add(myLine.ToVdline(doc, myColor))
 
             partialStart = partialStart.PolarUp(L1)
-            ' Z is forced to L1 so the second tick lands at the same Z as partialEndLine, the last
+            ' Z is forced to L2 so the second tick lands at the same Z as partialEndLine, the last
             ' point of the polyline.
-            partialStart.Z = L1
+            partialStart.Z = L2
             partialEnd = partialEnd.PolarUp(L1)
-            partialEnd.Z = L1
+            partialEnd.Z = L2
 
             myLine = New Line(partialStart, partialEnd)
             figures.Add(myLine.ToVdline(doc, myColor))
