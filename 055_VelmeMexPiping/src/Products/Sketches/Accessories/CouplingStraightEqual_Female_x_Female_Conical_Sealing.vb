@@ -182,7 +182,7 @@ drawCoupling:
 
             'Symmetric profile
             Dim pStart As Point = Point.Zero
-            Dim p1 = pStart.PolarUp(2 * L0)
+            Dim p1 = pStart.PolarUp(L0)
             Dim p2 = p1.PolarLeft((D1 - od) / 2)
             Dim p8 = pStart.PolarLeft((D1 - od) / 2)
 
