@@ -153,7 +153,7 @@ Namespace Products.Sketches.Accessories
 
         ReadOnly Property ConnectionPort2 As ConnectionPort
             Get
-                Dim P1 As New Point(0, 2 * Me.L0, 0)
+                Dim P1 As New Point(0, Me.L0, 0)
 
                 Dim P2 As New Point(P1.X, P1.Y + 1, P1.Z)
                 Dim Ln As New Line(P1, P2)
