@@ -162,7 +162,7 @@ Namespace Products.Sketches.Accessories
                     P_poly.Vertexes.Add(New Vertex(P7))
                     P_poly.Vertexes.Add(New Vertex(P8))
 
-                    For Each item In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P10, P9, Pipe1_Pitch)
+                    For Each item In VelmeMex.Products.Sketches.CommonSketches.InsertThreadPointsAcrossSegment_NEW(P9, P10, Pipe1_Pitch)
                         P_poly.Vertexes.Add(New Vertex(item))
                     Next
 
