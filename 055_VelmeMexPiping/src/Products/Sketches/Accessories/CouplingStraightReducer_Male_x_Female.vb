@@ -199,9 +199,9 @@ Namespace Products.Sketches.Accessories
                     Dim P11 As Point = P9.PolarUp(pipe2_spigot_length)
                     Dim P11_ As Point = P1.PolarUp(L1 - L2)
                     Dim P12 As Point = P11.PolarDown(pipe2_h)
-                    Dim P13 As Point = P12.PolarDown(pipe_socket_height)
+                    Dim P13 As Point = P12.PolarDown(pipe2_socket_height)
                     Dim P14 As Point = P12.PolarLeft((pipe2_socket_diameter - D2) / 2)
-                    Dim P15 As Point = P14.PolarDown(pipe_socket_height)
+                    Dim P15 As Point = P14.PolarDown(pipe2_socket_height)
 
                     ' The polyline is open: the P2 end is not joined back to P1.
                     Return New Polyline(False, {P1, P9, P13, P15, P14, P12, P11, P10, P11_, P20, P7, P6, P5, P4, P3, P2})
