@@ -64,14 +64,15 @@ Namespace Products.Sketches.Accessories
                     Case ModelConnection.PipeDNViewUnits.PEX
                         Return TeePiecePEX(doc, MyColor, lAssemblyView, CurveResolution)
                     Case ModelConnection.PipeDNViewUnits.Cu_Steel_OD
-                        ' Copper/steel OD sizes are drawn only for press and solder joints. For
-                        ' any other Connection1 no Return is reached, and the caller receives
-                        ' Nothing.
+                        ' Copper/steel OD sizes have their own profiles for press and solder
+                        ' joints. Any other Connection1 falls back to the default threaded profile.
                         Select Case AccessoryModel.PipeAccessoryTable.Connection1
                             Case ModelConnection.Connections.Press_Connection
                                 Return TeePieceCopperSteelPressed(doc, MyColor, lAssemblyView, CurveResolution)
                             Case ModelConnection.Connections.Solder_Connection
                                 Return TeePieceCopperSoldered(doc, MyColor, lAssemblyView, CurveResolution)
+                            Case Else
+                                Return TeePieceGunMetalThreaded(doc, MyColor, lAssemblyView, CurveResolution)
                         End Select
                     Case ModelConnection.PipeDNViewUnits.PP_R_OD
                         Return TeePiecePP_R_OD(doc, MyColor, lAssemblyView, CurveResolution)
