@@ -200,7 +200,7 @@ Namespace Products.Sketches.Accessories
         End Property
         Public ReadOnly Property ConnectionPort3 As ConnectionPort
             Get
-                Return New ConnectionPort(Vector3, AccessoryModel.Port2, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.PipeAccessory, Elements.PipeRunningFluid.Undefined, Color.Blue, "Port3", Nothing, Vector2, 0.08)
+                Return New ConnectionPort(Vector3, AccessoryModel.Port3, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.PipeAccessory, Elements.PipeRunningFluid.Undefined, Color.Blue, "Port3", Nothing, Vector2, 0.08)
             End Get
         End Property
         Public Overrides Function GetConnectionPorts(Optional extraData As ModelerExtraData = Nothing) As VelmeMex.TSystem.ComponentModel.ExtendedList(Of ConnectionPort)
