@@ -187,7 +187,7 @@ Namespace Products.Sketches.Accessories
                 Case ModelConnection.Directions.Inlet
                     Return ConnectionPort1
                 Case ModelConnection.Directions.Outlet
-                    Return ConnectionPort2
+                    Return ConnectionPort3
             End Select
             Return Nothing
         End Function
