@@ -223,7 +223,7 @@ Public Class CrossDrainagePolypropylene
             Case ModelConnection.Directions.Inlet
                 Return ConnectionPort1
             Case ModelConnection.Directions.Outlet
-                Return ConnectionPort2
+                Return ConnectionPort3
         End Select
         Return Nothing
     End Function
