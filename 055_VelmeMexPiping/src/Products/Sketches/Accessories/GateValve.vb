@@ -150,7 +150,7 @@ Namespace Products.Sketches.Accessories
             Get
 
                 Dim h As Double = 0
-                If AccessoryModel.Port1.Connection = ModelConnection.Connections.Thread_Connection AndAlso AccessoryModel.Port2.ThreadType = ModelConnection.TypeOfThread.Male Then
+                If AccessoryModel.Port2.Connection = ModelConnection.Connections.Thread_Connection AndAlso AccessoryModel.Port2.ThreadType = ModelConnection.TypeOfThread.Male Then
                     h = Me.L8
                 End If
 
