@@ -68,7 +68,7 @@ Namespace Products.Sketches.Accessories
             ' Rotation about Y leaves Y unchanged, so the rotation does not affect this shift. It
             ' places the second valve mH1 short of the outlet at L0.
             matValve.TranslateMatrix(0, Me.L0 - mH1, 0)
-            SketchesList.AddRange(PipeAccessorySketches.SpareParts_BallValve_FemaleFemale_NonSymetricalBody(doc, Me.AccessoryModel.Port1,
+            SketchesList.AddRange(PipeAccessorySketches.SpareParts_BallValve_FemaleFemale_NonSymetricalBody(doc, Me.AccessoryModel.Port2,
                                                                                                                      PipeAccessoryTable.ColorOfHandle.Black,
                                                                                                                      PipeAccessoryTable.OperationHandleShape.Aluminium_Butterfly_Handle_Type1,
                                                                                                                      mH1, mH2, mH3, mE1, mE2, mE3,
@@ -201,7 +201,7 @@ Namespace Products.Sketches.Accessories
                 'Simple sketch for Models
                 Dim Point0 = Point.Zero
                 Dim Point2 = New Point(0, Me.L1)
-                Dim Point3 = New Point(0, Me.L1, Me.L1)
+                Dim Point3 = New Point(0, Me.L1, Me.L2)
                 Dim Point4 = New Point(-Pipe1_OD / 2, 0, 0)
                 Dim Point5 = New Point(Pipe1_OD / 2, 0, 0)
                 Dim Polyline1 = New Polyline(Point0, Point2, Point3)
@@ -211,9 +211,9 @@ Namespace Products.Sketches.Accessories
                 Point4 = Point4.PolarUp(Me.L1)
                 ' PolarUp only moves the mark up to L1. Z is set separately to carry it to the end
                 ' of the horizontal leg.
-                Point4.Z = Me.L1
+                Point4.Z = Me.L2
                 Point5 = Point5.PolarUp(Me.L1)
-                Point5.Z = Me.L1
+                Point5.Z = Me.L2
                 Line1 = New Line(Point4, Point5)
                 SketchesList.Add(Line1.ToVdline(doc, color:=myColor))
             Else
