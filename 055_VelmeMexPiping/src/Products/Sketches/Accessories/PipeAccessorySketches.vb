@@ -321,7 +321,7 @@ Namespace Products.Sketches.Accessories
 				Case ModelConnection.Directions.Inlet
 					Return ConnectionPort1
 				Case ModelConnection.Directions.Outlet
-					Return ConnectionPort2
+					Return ConnectionPort3
 				Case Else
 			End Select
 			Return Nothing
@@ -376,7 +376,7 @@ Namespace Products.Sketches.Accessories
 			Get
 				Dim origin As New Point(0, yDim, 0, -1, -1)
 				Dim p As New Line(origin, New Point(origin.X, origin.Y + 1, origin.Z, -1, -1), "")
-				Return New ConnectionPort(p, AccessoryModel.Port1, ModelConnection.Directions.Inlet, ConnectionPort.ConnectionTypes.PipeAccessory, PipeRunningFluid.Undefined, Color.Red, "Port2", Nothing, Nothing, 0.08)
+				Return New ConnectionPort(p, AccessoryModel.Port2, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.PipeAccessory, PipeRunningFluid.Undefined, Color.Red, "Port2", Nothing, Nothing, 0.08)
 			End Get
 		End Property
 
