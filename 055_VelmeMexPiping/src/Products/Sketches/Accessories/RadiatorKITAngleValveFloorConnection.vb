@@ -49,7 +49,7 @@ Namespace Products.Sketches.Accessories
             End If
 
             OD1 = Pipe1_OD
-            ID1 = OD1 - 1 * Pipe1_Thickness
+            ID1 = OD1 - 2 * Pipe1_Thickness
             ' Diam2 is the mean of the pipe OD and L7, so OD1 = 0.020 and L7 = 0.030 give 0.025.
             ' It sets the collar width in both valve profiles.
             Diam2 = (OD1 + L7) / 2.0
