@@ -126,10 +126,15 @@ Public Class RadiatorValveStraightOrAngle
 #Region "Edges Connection Points:"
     Public ReadOnly Property ConnectionPort1 As ConnectionPort
         Get
-            ' Port 1 is at the origin and port 2 at L0 - L8 on Y, both pointing along +Y. These
-            ' are the two ends the straight outline spans.
+            ' For the straight valve port 1 is at the origin and port 2 at L0 - L8 on Y, both
+            ' pointing along +Y. These are the two ends the straight outline spans. For the angle
+            ' valve port 1 is at the end of the leg along -Z, pointing along +Z.
             Dim lPoint = New Point(0, 0, 0)
             Dim lLine As New Line(lPoint, New Point(lPoint.X, lPoint.Y + 1, lPoint.Z))
+            If AccessoryModel.PipeAccessoryTable.Ways = PipeAccessoryTable.NoOfWaysAndShape.TWO_WAY_ELBOW_90deg Then
+                lPoint = New Point(0, 0, -L2)
+                lLine = New Line(lPoint, New Point(lPoint.X, lPoint.Y, lPoint.Z + 1))
+            End If
             Return New ConnectionPort(lLine, AccessoryModel.Port1, ModelConnection.Directions.Inlet, ConnectionPort.ConnectionTypes.PipeAccessory, VelmeMex.Piping.Elements.PipeRunningFluid.Undefined, System.Drawing.Color.Red, "Port1", Nothing, Nothing, 0.08)
         End Get
     End Property
