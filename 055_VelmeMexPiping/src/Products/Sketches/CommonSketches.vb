@@ -283,7 +283,7 @@ Namespace Products.Sketches
                     FittingDiameter2 = 125
                     FittingHeight = 17
                 Case ModelConnection.ISO_228.FiveInches ' 5"
-                    PitchDiameter = 139.951
+                    PitchDiameter = 136.951
                     Pitch = 2.309
                     PipeThickness = 5
                     FittingDiameter1 = 165.6
@@ -401,7 +401,7 @@ Namespace Products.Sketches
                     FittingDiameter2 = 125
                     FittingHeight = 17
                 Case ModelConnection.ISO_7.FiveInches ' 5"
-                    Dp = 139.951
+                    Dp = 136.951
                     P = 2.309
                     PipeThickness = 5
                     FittingDiameter1 = 165.6
