@@ -147,6 +147,7 @@ Namespace Products.Sketches
                 nPipeAccessoryProfile.Vertexes.Add(New Vertex(pL13TestP2, 0))
                 nPipeAccessoryProfile.Vertexes.Add(New Vertex(pL13TestP3, 0))
                 nPipeAccessoryProfile.Vertexes.Add(New Vertex(pL10Left, 0))
+                nPipeAccessoryProfile.IsClosed = True
             End If
 
             Dim nMatrix As New VectorDraw.Geometry.Matrix
