@@ -103,7 +103,7 @@ Namespace Products.Sketches
                 ' one horizontal.
                 Dim pts21AA As New Point(pts22AA.X, pts12AA.Y, 0, -1, -1)
                 '
-                Segments3D = New Polyline(True, {pts0, pts0AA, pts6AA, pts5AA, pts10AA, pts12AA, pts21AA, pts22AA, pts17AA, pts3A, pts13A, pts15AA, pts14AA, pts139AA})
+                Segments3D = New Polyline(True, {pts0, pts0AA, pts6AA, pts5AA, pts10AA, pts12AA, pts21AA, pts22AA, pts17AA, pts15AA, pts14AA, pts139AA})
                 '
             Else
 
@@ -167,8 +167,8 @@ Namespace Products.Sketches
             Dim m1B As New Matrix
             m1B.RotateXMatrix(-Math.PI / 2)
             ' The translation follows the rotation, and swapping the two calls changes where the
-            ' nut lands. With L0 = 0.1, L6 = 0.01 and L8 = 0.015 the offset is 0.065.
-            m1B.TranslateMatrix(0, (L0 - 2 * L6 - L8), 0)
+            ' nut lands. With L0 = 0.1, L6 = 0.01, L8 = 0.015 and L11 = 0.002 the offset is 0.063.
+            m1B.TranslateMatrix(0, (L0 - 2 * L6 - L8 - L11), 0)
             list.Add(SpareParts_NutOuterHexagon(doc, L7, L6, Resolution, pColor, m1B, False, False))
             '
             Dim m1C As New Matrix
