@@ -483,7 +483,7 @@ Namespace Products.Sketches
                 Dim m49 As New Matrix
                 ' The nut sits on the socket floor at hc.
                 m49.TranslateMatrix(0, 0, hc)
-                lst.AddRange(SpareParts_SafetyNut(doc, StemDiameter, 0.004, 0.002, System.Drawing.Color.Silver, m49, Resolution))
+                lst.AddRange(SpareParts_SafetyNut(doc, StemDiameter / 2, 0.004, 0.002, System.Drawing.Color.Silver, m49, Resolution))
             End If
             lst.ForEach(Sub(fig) fig.Transformby(m))
             Return lst
