@@ -505,7 +505,7 @@ Namespace Products.Sketches
                 ' from the neck onto the nut.
                 Dim P8 As New Point(P7.X, P9.Y)
 
-                Prevolution = New Polyline(True, Pmid, P2, P3, P4, P5, P6, P7, P8, P9, P10)
+                Prevolution = New Polyline(True, Pmid, P1, P2, P3, P4, P5, P6, P7, P8, P9, P10)
                 ' The assembly view has no thread, so the nut below is placed at 0.
                 L8 = 0
             Else
