@@ -299,7 +299,7 @@ Namespace Products.Sketches
 
             Dim mex_Mostra = New Matrix()
             mex_Mostra.RotateXMatrix(Math.PI)
-            mex_Mostra.TranslateMatrix(0.0, 0.0, -L7 - l22)
+            mex_Mostra.TranslateMatrix(0.0, 0.0, -L8 - L7 - l22)
             ' The hose connection sizes are fixed and do not depend on Port1.
             result.Add(SpareParts_HoseConnection(doc, 2.5 / 100.0, 1.5 / 100.0, (0.7 / 100.0), (2.0 / 100.0), mex_Mostra, Resolution, pColor))
 
