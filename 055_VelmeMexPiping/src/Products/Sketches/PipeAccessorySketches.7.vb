@@ -266,7 +266,7 @@ Namespace Products.Sketches
             pList.Add(SpareParts_NutOuterHexagon(doc, L5, L6, Resolution, pColor, hmatNut, False, False))
 
             Dim mat As New Matrix
-            mat.TranslateMatrix(0, 0, d3 / 2)
+            mat.TranslateMatrix(0, 0, d2 / 2)
             pList.Add(VelmeMex.Drawings.CommonSketches.GetCylinderPolyface(doc, L4, L1 - d2 / 2, Resolution, False, pColor, mat))
 
             ' Handle figures go into the list before the side connection here, unlike the
@@ -285,7 +285,7 @@ Namespace Products.Sketches
                 ' shifted L8 less, so its top still lands at L13 - d2 / 2 - L13 = -d2 / 2, as in
                 ' the detailed branch.
                 Dim ph1 As Point = p0.PolarUp(L13 - d2 / 2 - L8)
-                Dim ph2 As Point = ph1.PolarLeft((L9 - d2) / 2)
+                Dim ph2 As Point = ph1.PolarLeft((L9 - d3) / 2)
                 Dim ph3 As Point = p0.PolarLeft((L9 - d3) / 2)
 
                 pPline = New Polyline(True, New Point() {p0, ph1, ph2, ph3})
