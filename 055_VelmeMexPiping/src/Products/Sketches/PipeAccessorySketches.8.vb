@@ -268,10 +268,10 @@ Namespace Products.Sketches
                 ' Both views end at the same place. The assembly profile is L8 shorter than the
                 ' detailed one, and M6 shifts it L8 less than M7 does.
                 P2 = P1.PolarUp(L13 - DBase2 / 2 - L8)
-                P3 = P2.PolarLeft((L9 - DBase2) / 2)
+                P3 = P2.PolarLeft((L9 - DBase1) / 2)
 
                 Dim P4pain As Point
-                P4pain = P1.PolarLeft((L9 - DBase2) / 2)
+                P4pain = P1.PolarLeft((L9 - DBase1) / 2)
 
                 pLine = New Polyline(True, {P1, P2, P3, P4pain})
                 ' Unlike the first body, no X rotation is applied here, so this port's axis is at
