@@ -349,7 +349,7 @@ Namespace Products.Sketches
                 ' and p12 mirror this from below, and the edge p11-p12 forms the narrower middle.
                 Dim p10 As VelmeMex.Geometry.Point = p9.PolarDown(tube2Offset)
                 Dim p11 As VelmeMex.Geometry.Point = p10.PolarDown(tubeOffset).PolarRight(tubeOffset)
-                Dim p16 As VelmeMex.Geometry.Point = p1.PolarLeft((L5 - thrdInnerDiameter) / 2)
+                Dim p16 As VelmeMex.Geometry.Point = p1.PolarLeft((L9 - thrdInnerDiameter) / 2)
                 Dim p15 As VelmeMex.Geometry.Point = p16.PolarUp(L7)
                 Dim p14 As VelmeMex.Geometry.Point = p15.PolarLeft((2 * L2 - L9) / 2)
                 Dim p13 As VelmeMex.Geometry.Point = p14.PolarUp(tube2Offset)
@@ -368,7 +368,7 @@ Namespace Products.Sketches
                 Dim p11 As VelmeMex.Geometry.Point = p10.PolarDown(tubeOffset).PolarRight(tubeOffset)
                 Dim p13 As VelmeMex.Geometry.Point = p1.PolarLeft((thrdPitch - thrdInnerDiameter) / 2)
                 Dim p14 As VelmeMex.Geometry.Point = p13.PolarUp(L8)
-                Dim p15 As VelmeMex.Geometry.Point = p14.PolarLeft((L5 - thrdPitch) / 2)
+                Dim p15 As VelmeMex.Geometry.Point = p14.PolarLeft((L9 - thrdPitch) / 2)
                 Dim p16 As VelmeMex.Geometry.Point = p15.PolarUp(L7)
                 Dim p17 As VelmeMex.Geometry.Point = p16.PolarLeft((2 * L2 - L9) / 2)
                 Dim p18 As VelmeMex.Geometry.Point = p17.PolarUp(tube2Offset)
@@ -407,7 +407,7 @@ Namespace Products.Sketches
             m2.TranslateMatrix(0, L8, 0)
             Dim m22 As Matrix = New Matrix
             m22.RotateXMatrix(-90 / 180 * Math.PI)
-            m22.TranslateMatrix(0, L8 + straigthLength + L6, 0)
+            m22.TranslateMatrix(0, L8 + straigthLength + L7, 0)
             figs.Add(SpareParts_NutOuterHexagon(doc, L9, L7, Resolution, pColor, m2, False, False))
             figs.Add(SpareParts_NutOuterHexagon(doc, L5, L6, Resolution, pColor, m22, False, False))
             ' PITCH
