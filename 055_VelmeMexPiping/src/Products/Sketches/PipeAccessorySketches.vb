@@ -176,6 +176,7 @@ Partial Public Class PipeAccessorySketches
             ' Assembly view removes the thread length at both ends. The shortened L0 also
             ' positions the arrows, body, neck, display and sensor below.
             L0 -= 2 * L8
+            L8 = 0
             pt1 = pt0.PolarUp(L0)
             pt3 = pt1.PolarLeft((threadDiameter - innerDiameter) / 2)
             pt4 = pt3.PolarDown((threadDiameter - meanDiameter) / 2).PolarRight((threadDiameter - meanDiameter) / 2)
