@@ -14,6 +14,8 @@ Namespace Products.Sketches
 
 	Public Class Util
 
+		Private Shared blackArrowCursor As Cursor
+
 		Public Shared Sub Update3DDrawing(ByVal Model As VelmeMex.Products.Model, ByVal vd As VectorDraw.Professional.Control.VectorDrawBaseControl, ByRef HasDrawing As Boolean, ByVal RenderMode As ViewTypes3D, Optional ByVal extraParameters As Object = Nothing)
 			' Without an active document, nothing is cleared or drawn.
 			If vd.ActiveDocument Is Nothing Then Exit Sub
@@ -23,7 +25,12 @@ Namespace Products.Sketches
 			' up.
 			vd.ActiveDocument.Model.Entities.RemoveAll()
 			DirectCast(vd, System.Windows.Forms.Control).BringToFront()
-			vd.SetCustomMousePointer(New Cursor(Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon))
+			If blackArrowCursor Is Nothing Then
+				Using bmp As System.Drawing.Bitmap = Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap
+					blackArrowCursor = New Cursor(bmp.GetHicon)
+				End Using
+			End If
+			vd.SetCustomMousePointer(blackArrowCursor)
 
 			' A model of any other type leaves the preview empty, though it is still zoomed and
 			' redrawn.
