@@ -99,8 +99,8 @@ Partial Public Class frmSelectAccessory
 
     ' Create the Display able object.
     _pnlAccessoriesData = New pnlAccessoriesData(_AccsLib.Categories, _AccsLib.GetAccessories(), _Units, Nothing, False)
-    ' Copied once, while the form's fields still hold their initial 0. Port sizes assigned to the
-    ' form after construction are not passed to the panel by this code.
+    ' Copied here, while the form's fields still hold their initial 0. Port sizes assigned to the
+    ' form after construction are passed to the panel again when the form loads.
     _pnlAccessoriesData.AcceptablePort1Size = Me.AcceptablePort1Size
     _pnlAccessoriesData.AcceptablePort2Size = Me.AcceptablePort2Size
     _pnlAccessoriesData.AcceptablePort3Size = Me.AcceptablePort3Size
@@ -231,7 +231,7 @@ Partial Public Class frmSelectAccessory
       Else
 
         For Each row As Infragistics.Win.UltraWinGrid.UltraGridRow In DBGridFavorites.Selected.Rows
-          accyModels.Add(CType(row.ListObject, Favorite(Of PipeAccessoryTable)).Reference)
+          accyModels.Add(CType(CType(row.ListObject, Favorite(Of ModelTable)).Reference, PipeAccessoryTable))
         Next
         If DBGridFavorites.ActiveRow IsNot Nothing Then
           accyModels.Add(CType(DBGridFavorites.ActiveRow.ListObject, Favorite(Of ModelTable)).Reference)
@@ -331,7 +331,9 @@ Partial Public Class frmSelectAccessory
   End Sub
 
   Private Sub frmSelectAccessory_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
-
+    _pnlAccessoriesData.AcceptablePort1Size = Me.AcceptablePort1Size
+    _pnlAccessoriesData.AcceptablePort2Size = Me.AcceptablePort2Size
+    _pnlAccessoriesData.AcceptablePort3Size = Me.AcceptablePort3Size
   End Sub
   Dim _lCheckByCode As Boolean
   Private Sub TreeView_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles MyTree.AfterCheck
