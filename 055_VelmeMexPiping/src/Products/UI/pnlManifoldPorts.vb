@@ -217,7 +217,7 @@ Partial Public Class pnlManifoldPorts
 
         ' Document is only created in InitializeVDraw, so before that an update changes the port
         ' list without drawing anything.
-        If Document Is Nothing Then Exit Sub
+        If Document Is Nothing OrElse _currentModel Is Nothing Then Exit Sub
 
         Dim Figures = _currentModel.GetModel3DFigures(Document.vdDoc, _units.Unit_Length, _RenderMode, 0, ManifoldNoOfHeaders.Both, True, 12, False)
 
