@@ -426,16 +426,16 @@ Public Class pnlValveKVs
 
             ' Each curve is computed in the fixed units the valve functions take, then converted
             ' back into display units before being compared with the axis limits.
-            Dim PDmin_kPa As Double = Me._units.Convert(Me._valveKVs.PDmin, Units.WaterPressureDrop.mmH2O)
-            Dim PDMax_kpa As Double = Me._units.Convert(Me._valveKVs.PDmax, Units.WaterPressureDrop.mmH2O)
+            Dim PDmin_kPa As Double = Units.UnitConverter.Convert(Me._valveKVs.PDmin, Me._valveKVs.PDUnit, Units.WaterPressureDrop.mmH2O)
+            Dim PDMax_kpa As Double = Units.UnitConverter.Convert(Me._valveKVs.PDmax, Me._valveKVs.PDUnit, Units.WaterPressureDrop.mmH2O)
 
             ' A constant-KV curve follows Δp ∝ G², which is a straight line on log-log axes, so
             ' two end points clipped to the chart box are enough to draw it.
             Dim Gmin_mh3 As Double = Products.ValveKVs.FindValve_G_lit_h(KVTurns.KV, PDmin_kPa)
             Dim Gmax_mh3 As Double = Products.ValveKVs.FindValve_G_lit_h(KVTurns.KV, PDMax_kpa)
 
-            Dim Gmin As Double = Units.UnitConverter.Convert(Gmin_mh3, Units.CircuitWaterFlowRate.m3_per_h, Me._units.Unit_CircuitWaterFlowRate)
-            Dim Gmax As Double = Units.UnitConverter.Convert(Gmax_mh3, Units.CircuitWaterFlowRate.m3_per_h, Me._units.Unit_CircuitWaterFlowRate)
+            Dim Gmin As Double = Units.UnitConverter.Convert(Gmin_mh3, Units.CircuitWaterFlowRate.m3_per_h, Me._valveKVs.GUnit)
+            Dim Gmax As Double = Units.UnitConverter.Convert(Gmax_mh3, Units.CircuitWaterFlowRate.m3_per_h, Me._valveKVs.GUnit)
 
             Dim pMin As Point
             Dim pMax As Point
@@ -444,9 +444,9 @@ Public Class pnlValveKVs
             If Gmin > Me._valveKVs.Gmin Then
                 pMin = New Geometry.Point(Gmin, Me._valveKVs.PDmin, 0, -1, -1)
             Else
-                Gmin_mh3 = Me._units.Convert(Me._valveKVs.Gmin, Units.CircuitWaterFlowRate.m3_per_h)
+                Gmin_mh3 = Units.UnitConverter.Convert(Me._valveKVs.Gmin, Me._valveKVs.GUnit, Units.CircuitWaterFlowRate.m3_per_h)
                 PDmin_kPa = Products.ValveKVs.FindValve_PD_kPa(KVTurns.KV, Gmin_mh3)
-                Dim PDmin As Double = Units.UnitConverter.Convert(PDmin_kPa, Units.WaterPressureDrop.mmH2O, Me._units.Unit_WaterPressureDrop)
+                Dim PDmin As Double = Units.UnitConverter.Convert(PDmin_kPa, Units.WaterPressureDrop.mmH2O, Me._valveKVs.PDUnit)
                 pMin = New Geometry.Point(Me._valveKVs.Gmin, PDmin, 0, -1, -1)
             End If
 
@@ -455,9 +455,9 @@ Public Class pnlValveKVs
             If Gmax < Me._valveKVs.Gmax Then
                 pMax = New Geometry.Point(Gmax, Me._valveKVs.PDmax, 0, -1, -1)
             Else
-                Gmax_mh3 = Me._units.Convert(Me._valveKVs.Gmax, Units.CircuitWaterFlowRate.m3_per_h)
+                Gmax_mh3 = Units.UnitConverter.Convert(Me._valveKVs.Gmax, Me._valveKVs.GUnit, Units.CircuitWaterFlowRate.m3_per_h)
                 PDMax_kpa = Products.ValveKVs.FindValve_PD_kPa(KVTurns.KV, Gmax_mh3)
-                Dim PDmax As Double = Units.UnitConverter.Convert(PDMax_kpa, Units.WaterPressureDrop.mmH2O, Me._units.Unit_WaterPressureDrop)
+                Dim PDmax As Double = Units.UnitConverter.Convert(PDMax_kpa, Units.WaterPressureDrop.mmH2O, Me._valveKVs.PDUnit)
                 pMax = New Geometry.Point(Me._valveKVs.Gmax, PDmax, 0, -1, -1)
             End If
 
