@@ -543,7 +543,7 @@ Public Class PipeSketcher
                         prevSegm = pp.PolySegments.Item(pp.PolySegments.IndexOf(pS) - 1)
                     End If
                     If pp.PolySegments.IndexOf(pS) < pp.PolySegments.Count - 1 Then
-                        prevSegm = pp.PolySegments.Item(pp.PolySegments.IndexOf(pS) + 1)
+                        nextSegm = pp.PolySegments.Item(pp.PolySegments.IndexOf(pS) + 1)
                     End If
                     pf.Generate3dPathSection(pln, circle, New VectorDraw.Geometry.gPoint(0, 0), CylinderResolution, 1, New VectorDraw.Geometry.Vector(nextSegm.StartVertex.ToVdVertex, nextSegm.EndVertex.ToVdVertex),
                                              New VectorDraw.Geometry.Vector(prevSegm.EndVertex.ToVdVertex, prevSegm.StartVertex.ToVdVertex))
@@ -615,7 +615,7 @@ Public Class PipeSketcher
                             mCorner.TranslateMatrix(v.Top.TogPoint)
                             IsInversedTorus = True
                         End If
-                        Dim pF As vdPolyface = VelmeMex.Drawings.CommonSketches.GetPolyfaceFromTorus(doc, Math.PI / 2, False, FilletRadius, PipeDiameter / 2, NrOfFaces, 4, Color, mCorner)
+                        Dim pF As vdPolyface = VelmeMex.Drawings.CommonSketches.GetPolyfaceFromTorus(doc, Math.PI / 2, IsInversedTorus, FilletRadius, PipeDiameter / 2, NrOfFaces, 4, Color, mCorner)
                         list.Add(pF)
                     End If
                 End If
@@ -789,17 +789,17 @@ Public Class PipeSketcher
         Public ReadOnly Property AttachedToTop As Boolean
             Get
                 If HasPrevious Then
-                    ' Neighbours must be horizontal segments: DirectCast throws
-                    ' InvalidCastException for any other type. A match within 0.001 in Z counts as
+                    ' Only horizontal neighbours count; any other type is not attached. A match
+                    ' within 0.001 in Z counts as
                     ' attached.
-                    Dim hPrev As HorizontalPipeSegment = DirectCast(Previous, HorizontalPipeSegment)
-                    If Math.Abs(hPrev.Z - Top.Z) < 0.001 Then
+                    Dim hPrev As HorizontalPipeSegment = TryCast(Previous, HorizontalPipeSegment)
+                    If hPrev IsNot Nothing AndAlso Math.Abs(hPrev.Z - Top.Z) < 0.001 Then
                         Return True
                     End If
                 End If
                 If HasNext Then
-                    Dim hNext As HorizontalPipeSegment = DirectCast(Next_, HorizontalPipeSegment)
-                    If Math.Abs(hNext.Z - Top.Z) < 0.001 Then
+                    Dim hNext As HorizontalPipeSegment = TryCast(Next_, HorizontalPipeSegment)
+                    If hNext IsNot Nothing AndAlso Math.Abs(hNext.Z - Top.Z) < 0.001 Then
                         Return True
                     End If
                 End If
@@ -809,14 +809,14 @@ Public Class PipeSketcher
         Public ReadOnly Property AttachedToBottom As Boolean
             Get
                 If HasPrevious Then
-                    Dim hPrev As HorizontalPipeSegment = DirectCast(Previous, HorizontalPipeSegment)
-                    If Math.Abs(hPrev.Z - Bottom.Z) < 0.001 Then
+                    Dim hPrev As HorizontalPipeSegment = TryCast(Previous, HorizontalPipeSegment)
+                    If hPrev IsNot Nothing AndAlso Math.Abs(hPrev.Z - Bottom.Z) < 0.001 Then
                         Return True
                     End If
                 End If
                 If HasNext Then
-                    Dim hNext As HorizontalPipeSegment = DirectCast(Next_, HorizontalPipeSegment)
-                    If Math.Abs(hNext.Z - Bottom.Z) < 0.001 Then
+                    Dim hNext As HorizontalPipeSegment = TryCast(Next_, HorizontalPipeSegment)
+                    If hNext IsNot Nothing AndAlso Math.Abs(hNext.Z - Bottom.Z) < 0.001 Then
                         Return True
                     End If
                 End If
@@ -957,7 +957,7 @@ Public Class PipeSketcher
         ' Tilt from the drop over the segment length. A segment rising at 45° gives -π/4. A
         ' zero-length segment divides by zero.
         Dim x As Double = Math.Asin((PipeDirection.FromPoint.Z - PipeDirection.ToPoint.Z) / PipeDirection.Length) 'the oposite angle of our triangle desired
-        m.RotateZMatrix(z) : m.RotateXMatrix(x)
+        m.RotateYMatrix(Geometry.Angle.DToR(AccessoryAngleAxis)) : m.RotateZMatrix(z) : m.RotateXMatrix(x)
         m.TranslateMatrix(InletConnectionPoint.TogPoint)
 
         'this is minimum angle to transfer start pipe vector to end pipe vector
