@@ -181,9 +181,11 @@ Public MustInherit Class Riser
             End If
         Next
 
-        For Each dhwNode In _DHWBoilerDrawLastNodes
-            DrawNode_Recursively(dhwNode)
-        Next
+        Dim dhwIndex As Integer = 0
+        Do While dhwIndex < _DHWBoilerDrawLastNodes.Count
+            DrawNode_Recursively(_DHWBoilerDrawLastNodes(dhwIndex))
+            dhwIndex += 1
+        Loop
 
         Debug.Print(" ------------ StrayNodes ----------- ")
         For Each node In strayNodes
@@ -402,15 +404,18 @@ Public MustInherit Class Riser
         For Each cpr In connectedPipeRoutes
             For Each sn In node.SubNodes
                 ' A subnode is matched by a route's from, to or loop elements. A subnode matched
-                ' by several routes is added once per route, and a subnode matched by none is left
-                ' out of the result.
+                ' by several routes is added once, at its first route, and a subnode matched by
+                ' none is appended after the matched ones in tree order.
                 If cpr.FromElement.Guid = sn.Payload.Element.Guid OrElse
                 cpr.ToElement.Guid = sn.Payload.Element.Guid OrElse cpr.LoopElements.Select(Function(e) CType(e, Element).Guid).Contains(sn.Payload.Element.Guid) Then
                 Else
                     Continue For
                 End If
-                newsn.Add(sn)
+                If Not newsn.Contains(sn) Then newsn.Add(sn)
             Next
+        Next
+        For Each sn In node.SubNodes
+            If Not newsn.Contains(sn) Then newsn.Add(sn)
         Next
 
         Return newsn
