@@ -102,6 +102,7 @@ Public Class RiserColumnSketch : Implements IRiserSketch
                 Dim cp1 As New gPoint(PrimarySupplyPoint.x, y + ConPointsYOff * 5 + RiserSettings.DX_H1_R1)
                 Dim cp2 As New gPoint(PrimaryReturnPoint.x, y + ConPointsYOff * 5)
                 cp = New VelmeMex.TSystem.Tuple(Of gPoint, gPoint)(cp1, cp2)
+                _ProvidedConnectionsPoints(floor) = cp
             End If
             Return cp
         End Get
