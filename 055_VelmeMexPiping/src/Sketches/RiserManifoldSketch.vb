@@ -374,8 +374,8 @@ Namespace Sketches
         End Function
 
         ''' <summary>
-        ''' Draws the hot or supply header, the cabinet, the texts and one drop per existing hot
-        ''' port, and appends one supply point per drop.
+        ''' Draws the hot or supply header, the cabinet and one drop per existing hot port, and
+        ''' appends one supply point per drop. The caller draws the name and header texts.
         ''' </summary>
         Private Function AddFiguresSupplyHeaderPlusValves(pH1 As gPoint) As List(Of vdFigure)
             Dim Figures As List(Of vdFigure) = New List(Of vdFigure)
@@ -421,19 +421,6 @@ Namespace Sketches
 
             ' ## Cabinet ##
             Figures.Add(Document.CreateRectangle(False, "0", PenColors.byLayer, pT1:=p_cabinet, dx:=sx_cabinet, dy:=sy_cabinet))
-
-            '''''''''' The text of manifold drawn HERE FOR EASY COODINATION '''''''''
-            Dim pStart As gPoint = p_cabinet.Polar(90 / 180 * Math.PI, sy_cabinet + 6).Polar(0, sx_cabinet / 2)
-            pStart.y = RiserSettings.DY_Text_Level
-            Figures.Add(Document.CreateText(False, Manifold.Name, pStart, RiserSettings.DeviceNameTextHeight, 0, PenColors.byLayer, HorJust.vdTextHorMid, VerJust.vdTextVerMid, "TEXT"))
-
-            ' The text of DHW
-            pStart = pStart.Polar(3 * Math.PI / 2, 1.5 * RiserSettings.DevicePropertiesTextHeight)
-            Figures.Add(Document.CreateText(False, Manifold.DHWFullText, pStart, RiserSettings.DevicePropertiesTextHeight, 0, PenColors.red, HorJust.vdTextHorMid, VerJust.vdTextVerMid, "TEXT"))
-
-            ' The text of DCW
-            pStart = pStart.Polar(3 * Math.PI / 2, 1.5 * RiserSettings.DevicePropertiesTextHeight)
-            Figures.Add(Document.CreateText(False, Manifold.DCWFullText, pStart, RiserSettings.DevicePropertiesTextHeight, 0, PenColors.green, HorJust.vdTextHorMid, VerJust.vdTextVerMid, "TEXT"))
 
             Dim pSupply As gPoint
             If Not Manifold.IncomingPipeRoute Is Nothing Then pSupply = PrimarySupplyPoint.Polar(180 / 180 * Math.PI, RiserSettings.DX_Bet_FCU * 2 + RiserSettings.DX_H1_R1)
