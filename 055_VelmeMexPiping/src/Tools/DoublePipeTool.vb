@@ -271,8 +271,8 @@ Namespace Tools
                     Where item.Floor Is Building.ActiveFloor.FloorBelow).OfType(Of IPipeConnectableElement).ToList
         End Function
         Private Function GetUnconnectedDoublePipeConnectionPointsOfBelowAndAboveFloor() As IEnumerable(Of ConnectionPoint)
-            Dim points = GetUnconnectedDoublePipeConnectionPoints(GetFloorBelowAndAbovePipeConnectableElements)
-            points.ToList.ForEach(Sub(p)
+            Dim points = GetUnconnectedDoublePipeConnectionPoints(GetFloorBelowAndAbovePipeConnectableElements).ToList
+            points.ForEach(Sub(p)
                                       AdjustZ(p)
                                   End Sub)
             Return points
@@ -1415,6 +1415,7 @@ Namespace Tools
                 Case "createdoublepipe"
                     _Mode = Mode.CreatePipe
                     uptools = True
+                    Reset()
                 Case "splitdoublepipe"
                     _Mode = Mode.SplitPipe
                     uptools = True
