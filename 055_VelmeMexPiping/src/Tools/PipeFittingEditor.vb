@@ -42,7 +42,7 @@ Namespace Tools
           For Each v In f.ConnectedPoints2D
             p1s.Add(v.GetDisplaced(l))
           Next
-          Figures.AddRange(PipeFitting.GetFigures(vd.BaseControl.ActiveDocument, p0, p1s, Color.Red, Fitting.ConnectionOffset2D))
+          Figures.AddRange(PipeFitting.GetFigures(vd.BaseControl.ActiveDocument, p0, p1s, Color.Red, f.ConnectionOffset2D))
         ElseIf TypeOf e Is ConnectionPipe Then
           Dim pipe As ConnectionPipe = DirectCast(e, ConnectionPipe)
           Dim p As New Geometry.Polyline(pipe.Polyline)
