@@ -118,10 +118,15 @@ Public Class PipeRouteEditor
         Dim modifications As New PipeModifications(changes)
         Dim newPipeRoutes As New List(Of PipeRoute)
 
-        ' Numbering continues after the existing routes. With 3 routes the next is "R04". The
+        ' Numbering continues after the existing routes and after the highest "R" number in use,
+        ' so no later name repeats one still in use. With 3 routes the next is "R04". The
         ' counter is passed ByRef, so split routes go on from where new-pipe routes stopped. D2
         ' pads only to two digits, so 100 gives "R100".
         Dim pipeRouteNameCounter As Integer = project.PipeRoutes.Count + 1
+        For Each route In project.PipeRoutes
+            Dim usedNumber As Integer
+            If route.Name IsNot Nothing AndAlso route.Name.StartsWith("R") AndAlso Integer.TryParse(route.Name.Substring(1), usedNumber) AndAlso usedNumber >= pipeRouteNameCounter Then pipeRouteNameCounter = usedNumber + 1
+        Next
         Dim createdPipeRoutes = CreatePipeRoutesForNewPipes(pSystem, modifications.NewPipes, dmin, pipeRouteNameCounter)
         newPipeRoutes.AddRange(createdPipeRoutes)
         changes.AddRange(newPipeRoutes.Select(Function(pipeRoute) UndoableChange.AddToList(pipeRoute, project.PipeRoutes)))
