@@ -38,8 +38,7 @@ Namespace Tools
             ' A paired pipe is tagged through its pair, so it must not also be tagged as a single.
             RemovePairedPipes(pipePairs, singlePipesToTag)
 
-            Dim firstPipe = singlePipesToTag.FirstOrDefault
-            If firstPipe IsNot Nothing Then InitializePipeTag(firstPipe)
+            singlePipesToTag.ForEach(Sub(sp) InitializePipeTag(sp))
 
             ' Item2 is placed first, so its TagPoint is already set when Item1 is placed against
             ' it. Only Item1 of each pair shows its tag.
