@@ -294,7 +294,7 @@ Class BranchPipeHandler
             Dim firstPoint = DirectCast(pipeTool.Points.First, ConnectionPoint)
             ' A branch starting at a water meter never snaps onto pipes. The test matches the type
             ' name case-insensitively.
-            If firstPoint.TopMostElement.GetType.ToString.ToLowerInvariant.Contains("watermeter") Then
+            If firstPoint.TopMostElement IsNot Nothing AndAlso firstPoint.TopMostElement.GetType.ToString.ToLowerInvariant.Contains("watermeter") Then
                 Return Nothing
 
             End If
