@@ -27,7 +27,7 @@ Friend Class ByPassHandler
 
     ''' <summary>
     ''' The first two clicks count only if they land on a connection pipe. The third click is
-    ''' accepted anywhere and builds the bypass.
+    ''' accepted anywhere once the offset corners are known, and builds the bypass.
     ''' </summary>
     Public Overrides Sub MouseUp(pt As ConnectionPoint)
         If Me.pipeTool.Points.Count < 2 Then
@@ -35,6 +35,7 @@ Friend Class ByPassHandler
                 Me.pipeTool.Points.Add(pt)
             End If
         Else
+            If Not Me.SelectedPipe.GetFinalPolyline3D().LastSegment.IsVertical3D AndAlso (DirectCast(Me.pipeTool.Points(0), ConnectionPoint).RefPoint Is Nothing OrElse DirectCast(Me.pipeTool.Points(1), ConnectionPoint).RefPoint Is Nothing) Then Return
             Me.pipeTool.Points.Add(pt)
             Me.ByPassPipe(Me.pipeTool.Points)
         End If
@@ -54,7 +55,7 @@ Friend Class ByPassHandler
         If points.Count < 3 Then Return
         ' Both connection points must lie on the selected pipe. Otherwise nothing is changed.
         If Not points(0).TopMostElement Is Me.SelectedPipe OrElse Not points(1).TopMostElement Is Me.SelectedPipe Then Return
-        Dim pipeInVerticalView As Boolean = Me.SelectedPipe.HasVerticalSegment
+        Dim pipeInVerticalView As Boolean = Me.SelectedPipe.GetFinalPolyline3D().LastSegment.IsVertical3D
         Dim originalLastSegment As Line = Me.SelectedPipe.GetFinalPolyline3D().LastSegment
         Dim byPassPipeLine As Line = Me.GetByPassPipeLine(originalLastSegment)
         Dim ptConn1 As aPoint = points(0)
@@ -85,6 +86,7 @@ Friend Class ByPassHandler
             ' the two offset corners.
             ptElbow1 = DirectCast(ptConn1, ConnectionPoint).RefPoint
             ptElbow2 = DirectCast(ptConn2, ConnectionPoint).RefPoint
+            If ptElbow1 Is Nothing OrElse ptElbow2 Is Nothing Then Return
         End If
         ' New names continue the P/F numbering from the current element counts.
         Dim cntPipes As Integer = Me.pipeTool.Building.CountElements(GetType(ConnectionPipe)) + 1
@@ -156,12 +158,12 @@ Friend Class ByPassHandler
 
     ''' <summary>
     ''' The preview depends on progress. With fewer than two points it dimensions along the pipe,
-    ''' with two it previews the offset, and after that it shows the connector line.
+    ''' with two it previews the offset, or the connector line when the pipe is vertical.
     ''' </summary>
     Public Function GetByPassFigures(pt As aPoint) As List(Of vdFigure)
         Dim pt1 As ConnectionPoint = pt
         Dim figures As New List(Of vdFigure)
-        Dim pipeInVertView As Boolean = Me.SelectedPipe.HasVerticalSegment
+        Dim pipeInVertView As Boolean = Me.SelectedPipe.GetFinalPolyline3D().LastSegment.IsVertical3D
         Dim originalLastSegment As Line = Me.SelectedPipe.GetFinalPolyline3D().LastSegment
         Dim byPassPipeLine As Line = Me.GetByPassPipeLine(originalLastSegment)
         If Me.pipeTool.Points.Count < 2 Then
@@ -201,7 +203,7 @@ Friend Class ByPassHandler
                     Next
                 End If
             End If
-        ElseIf Me.pipeTool.Points.Count = 2 Then
+        ElseIf Me.pipeTool.Points.Count = 2 AndAlso Not pipeInVertView Then
             If Not pipeInVertView Then
                 For Each ptSnap As aPoint In Me.pipeTool.Points
                     figures.AddRange(ActionDrawFigures.GetSnapToPointFigures(Me.pipeTool.document, DirectCast(ptSnap, Point).TogPoint))
@@ -293,7 +295,7 @@ Friend Class ByPassHandler
         ' The threshold is given in pixels, so the snap distance stays constant on screen at any
         ' zoom.
         Dim closestDist As Double = Me.pipeTool.Building.DefaultValues.PointProximityThresholdPixels * Me.pipeTool.PixelSize
-        Dim pipeInVertView As Boolean = Me.SelectedPipe.HasVerticalSegment
+        Dim pipeInVertView As Boolean = Me.SelectedPipe.GetFinalPolyline3D().LastSegment.IsVertical3D
         Dim originalLastSegment As Line = Me.SelectedPipe.GetFinalPolyline3D().LastSegment
         Dim byPassPipeLine As Line = Me.GetByPassPipeLine(originalLastSegment)
         If Me.pipeTool.Points.Count < 2 Then
@@ -305,7 +307,7 @@ Friend Class ByPassHandler
                 DirectCast(ret, Point).Y = ptProj.Y
                 DirectCast(ret, Point).Z = If(pipeInVertView, 0, Me.SelectedPipe.Elevation)
             End If
-        ElseIf Me.pipeTool.Points.Count = 2 Then
+        ElseIf Me.pipeTool.Points.Count = 2 AndAlso Not pipeInVertView Then
             If Not pipeInVertView Then
                 ' Both picked points are shifted by the midpoint-to-cursor vector, which gives a
                 ' parallel line through the cursor. Projecting the points back onto that line
