@@ -14,6 +14,10 @@ Namespace Tools.PipeToolHandlers
 Public Class ElevatePipeHandler
     Inherits PipeToolHandler
 
+    ' Next free indices carried between ElevatePipe calls that build one command.
+    Private nextPipeInd As Integer = 0
+    Private nextFittingIndex As Integer = 0
+
     Public Sub New(ByVal tool As PipeTool)
         MyBase.New(tool)
     End Sub
@@ -37,36 +41,41 @@ Public Class ElevatePipeHandler
 
     Public Sub ElevatePipe(ByVal pipe As ConnectionPipe)
         Dim twinPipe As ConnectionPipe = pipe.GetTwinPipe
-        Dim frm As New frmElevatePipe(pipe.Elevation, twinPipe IsNot Nothing)
-        ' Under unit tests the dialog is never shown, and the form's default SelectedParameters
-        ' are used.
-        If TSystem.UnitTestsUtil.InUnitTests OrElse frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim changes As New List(Of UndoableChange)
-            Dim params As frmElevatePipe.Parameters = frm.SelectedParameters
-            Dim newElevation As Double = params.NewElevation
-            ' In Difference mode the entry is an offset: 0.500 on a pipe at 2.000 gives 2.500.
-            If params.ElevationMode = frmElevatePipe.Parameters.ElevationModes.Difference Then
-                newElevation += pipe.Elevation
+        nextPipeInd = 0
+        nextFittingIndex = 0
+        Using frm As New frmElevatePipe(pipe.Elevation, twinPipe IsNot Nothing)
+            ' Under unit tests the dialog is never shown, and the form's default SelectedParameters
+            ' are used.
+            If TSystem.UnitTestsUtil.InUnitTests OrElse frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Dim changes As New List(Of UndoableChange)
+                Dim params As frmElevatePipe.Parameters = frm.SelectedParameters
+                Dim newElevation As Double = params.NewElevation
+                ' In Difference mode the entry is an offset: 0.500 on a pipe at 2.000 gives 2.500.
+                If params.ElevationMode = frmElevatePipe.Parameters.ElevationModes.Difference Then
+                    newElevation += pipe.Elevation
+                End If
+                changes.AddRange(ElevatePipe(pipe, newElevation))
+                If twinPipe IsNot Nothing AndAlso params.DoublePipe Then
+                    ' The twin keeps its offset from this pipe. With the pipe at 2.000, the twin at
+                    ' 2.300 and a new elevation of 3.000, elevDiff is -0.300 and the twin goes to
+                    ' 3.300.
+                    Dim elevDiff As Double = pipe.Elevation - twinPipe.Elevation
+                    Dim newTwinElevation As Double = newElevation - elevDiff
+                    changes.AddRange(ElevatePipe(twinPipe, newTwinElevation))
+                End If
+                Dim cmd As New ArchElementCommand(changes, pipeTool("Msg_ChangedElevation", pipe.Name, pipe.Elevation.ToString("N3"), newElevation.ToString("N3")))
+                pipeTool.RaiseUndoableCommand(cmd)
             End If
-            changes.AddRange(ElevatePipe(pipe, newElevation))
-            If twinPipe IsNot Nothing AndAlso params.DoublePipe Then
-                ' The twin keeps its offset from this pipe. With the pipe at 2.000, the twin at
-                ' 2.300 and a new elevation of 3.000, elevDiff is -0.300 and the twin goes to
-                ' 3.300.
-                Dim elevDiff As Double = pipe.Elevation - twinPipe.Elevation
-                Dim newTwinElevation As Double = newElevation - elevDiff
-                changes.AddRange(ElevatePipe(twinPipe, newTwinElevation))
-            End If
-            Dim cmd As New ArchElementCommand(changes, pipeTool("Msg_ChangedElevation", pipe.Name, pipe.Elevation.ToString("N3"), newElevation.ToString("N3")))
-            pipeTool.RaiseUndoableCommand(cmd)
-        End If
+        End Using
+        nextPipeInd = 0
+        nextFittingIndex = 0
     End Sub
 
     Public Function ElevatePipe(ByVal pipe As ConnectionPipe, ByVal newElevation As Double) As List(Of UndoableChange)
         ' The counters start past the current element counts so that added fittings and pipes get
         ' new names. They are bumped after each addition.
-        Dim pipeInd As Integer = pipe.Floor.Building.CountElements(GetType(ConnectionPipe)) + 1
-        Dim fittingIndex As Integer = pipe.Floor.Building.CountElements(GetType(PipeFitting)) + 1
+        Dim pipeInd As Integer = Math.Max(pipe.Floor.Building.CountElements(GetType(ConnectionPipe)) + 1, nextPipeInd)
+        Dim fittingIndex As Integer = Math.Max(pipe.Floor.Building.CountElements(GetType(PipeFitting)) + 1, nextFittingIndex)
         Dim changes As New List(Of UndoableChange)
         ' Each UndoableChange takes the new value first and the old value second.
         changes.Add(New UndoableChange(pipe, "Elevation", newElevation, pipe.Elevation))
@@ -166,6 +175,8 @@ Public Class ElevatePipeHandler
                 End If
             End If
         Next
+        nextPipeInd = pipeInd + 1
+        nextFittingIndex = fittingIndex
         Return changes
     End Function
 
