@@ -467,10 +467,12 @@ Namespace Tools.PipeToolHandlers
                     pcreated.Add(prp)
                     changes.Add(UndoableChange.AddToList(prp, pipeTool.Building.Elements))
                     pipesCount += 1
-                    ' Both port names go onto the first pipe only.
+                    ' The from port name goes onto the first pipe, the to port name onto the last.
                     If i = 0 Then
-                        ' Set the names of the connection ports of the first pipe
+                        ' Set the name of the from connection port of the first pipe
                         prp.FromElementConnectionPortName = FromElementConnectionPortName
+                    End If
+                    If i = segments.Count - 1 Then
                         prp.ToElementConnectionPortName = ToElementConnectionPortName
                     End If
                     'Connecting with other pipes
