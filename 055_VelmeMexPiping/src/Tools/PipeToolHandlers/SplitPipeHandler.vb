@@ -95,9 +95,9 @@ Namespace Tools.PipeToolHandlers
         For Each line In p1.Polyline.LineSegments
           If line.PointOnLine(p) Then
             Dim v As New Vertex(p)
-            Dim slopeAngle As Double = Math.Asin((line.ToPoint.Z - p1.FromPoint.Z) / line.Length)
-            Dim finalZvalueDifference As Double = Math.Tan(slopeAngle) * p1.FromPoint.Distance2D(p)
-            v.Z = finalZvalueDifference
+            Dim slopeAngle As Double = Math.Asin((line.ToPoint.Z - line.FromPoint.Z) / line.Length)
+            Dim finalZvalueDifference As Double = Math.Tan(slopeAngle) * line.FromPoint.Distance2D(p)
+            v.Z = line.FromPoint.Z + finalZvalueDifference
             ' ind is the index of the end vertex of the hit segment. Inserting there places the
             ' vertex between that segment's two ends: segment 0 inserts at index 1.
             changes.Add(UndoableChange.AddToList(v, p1.Polyline.VertexesEditable, , , ind))
