@@ -108,44 +108,45 @@ Namespace Tools
             ' An empty route list adds no changes.
             If Not pRoutesToDelete.Any Then Exit Sub
 
-            ' Only the first route in the list is inspected for end accessories.
-            Dim pRoute = pRoutesToDelete(0)
+            ' Every route in the list is inspected for end accessories.
+            For Each pRoute In pRoutesToDelete
 
-            ' CType gives Nothing when the route has no start element and throws if the element
-            ' does not implement IPipeConnectableElement.
-            Dim iceFromElement = CType(pRoute.FromElement, IPipeConnectableElement)
-            If iceFromElement IsNot Nothing Then
-                For Each pLink In iceFromElement.PipeLinks
-                    If pLink.Pipe Is Nothing Then Continue For
-                    If pLink.Pipe.PipeRoute Is pRoute Then
-                        If pLink.Accessories Is Nothing Then Continue For
-                        If pLink.Accessories.Count > 0 Then
-                            ' Only the final accessory on the link is considered, and only when
-                            ' its modeler is in ListOf3DModelerToCheck.
-                            Dim acc = pLink.Accessories.LastItem
-                            If ListOf3DModelerToCheck.Contains(acc.Table.Modeler) Then
-                                cmd.Changes.Add(UndoableChange.RemoveFromList(acc, pLink.Accessories))
+                ' CType gives Nothing when the route has no start element and throws if the element
+                ' does not implement IPipeConnectableElement.
+                Dim iceFromElement = CType(pRoute.FromElement, IPipeConnectableElement)
+                If iceFromElement IsNot Nothing Then
+                    For Each pLink In iceFromElement.PipeLinks
+                        If pLink.Pipe Is Nothing Then Continue For
+                        If pLink.Pipe.PipeRoute Is pRoute Then
+                            If pLink.Accessories Is Nothing Then Continue For
+                            If pLink.Accessories.Count > 0 Then
+                                ' Only the final accessory on the link is considered, and only when
+                                ' its modeler is in ListOf3DModelerToCheck.
+                                Dim acc = pLink.Accessories.LastItem
+                                If ListOf3DModelerToCheck.Contains(acc.Table.Modeler) Then
+                                    cmd.Changes.Add(UndoableChange.RemoveFromList(acc, pLink.Accessories))
+                                End If
                             End If
                         End If
-                    End If
-                Next
-            End If
+                    Next
+                End If
 
-            Dim iceToElement = CType(pRoute.ToElement, IPipeConnectableElement)
-            If iceToElement IsNot Nothing Then
-                For Each pLink In iceToElement.PipeLinks
-                    If pLink.Pipe Is Nothing Then Continue For
-                    If pLink.Pipe.PipeRoute Is pRoute Then
-                        If pLink.Accessories Is Nothing Then Continue For
-                        If pLink.Accessories.Count > 0 Then
-                            Dim acc = pLink.Accessories.LastItem
-                            If ListOf3DModelerToCheck.Contains(acc.Table.Modeler) Then
-                                cmd.Changes.Add(UndoableChange.RemoveFromList(acc, pLink.Accessories))
+                Dim iceToElement = CType(pRoute.ToElement, IPipeConnectableElement)
+                If iceToElement IsNot Nothing Then
+                    For Each pLink In iceToElement.PipeLinks
+                        If pLink.Pipe Is Nothing Then Continue For
+                        If pLink.Pipe.PipeRoute Is pRoute Then
+                            If pLink.Accessories Is Nothing Then Continue For
+                            If pLink.Accessories.Count > 0 Then
+                                Dim acc = pLink.Accessories.LastItem
+                                If ListOf3DModelerToCheck.Contains(acc.Table.Modeler) Then
+                                    cmd.Changes.Add(UndoableChange.RemoveFromList(acc, pLink.Accessories))
+                                End If
                             End If
                         End If
-                    End If
-                Next
-            End If
+                    Next
+                End If
+            Next
 
 
         End Sub
@@ -336,7 +337,7 @@ Namespace Tools
                 'handle next pipe route not looped. Extract all "next pipe routes" that have not yet been deleted, in order to close the space
                 Dim qNextPRoutes = pr.NextPipeRoutes
                 ' In case of loops, one needs to clean up double entries
-                Dim nextPRoutes = qNextPRoutes.Where(Function(n) n IsNot Nothing).ToList
+                Dim nextPRoutes = qNextPRoutes.Where(Function(n) n IsNot Nothing AndAlso Not pRoutestoDelete.Contains(n)).Distinct.ToList
                 ' This sets the flag directly, outside the undo changes.
                 For Each npr In nextPRoutes
                     npr.NeedsResketch = True
@@ -516,9 +517,12 @@ Namespace Tools
             'add any possibly missing accessory lists to the manifold
 
             Dim missingLists As New TList(Of PipeAccessoryCollection)
-            ' One empty collection is created per port of difference, whichever side is larger.
-            ' Example: 8 current ports and 10 new ones give 2. Equal counts give none.
-            For i = 1 To Math.Abs(cSecondaryPorts - cConnectionPorts)
+            For Each acl In manifold.RawSecondaryAccessoryLists
+                missingLists.Add(acl)
+            Next
+            ' One empty collection is created per added port, after the kept existing lists.
+            ' Example: 8 current ports and 10 new ones give 2. Equal or fewer new ports give none.
+            For i = 1 To cConnectionPorts - cBound
                 missingLists.Add(New PipeAccessoryCollection)
             Next
             Dim additionalChanges As New List(Of UndoableChange)
