@@ -452,7 +452,7 @@ Public MustInherit Class PumpTool : Implements ITool
             Case "modelsizing"
                 propGrid.Properties("Model").AllowEdit = BoundObject.ModelSizing = Sizing.ByUser
             Case "unbound_modeltable"
-                Dim pm As PropData = propGrid.Properties("UBOUND_Model")
+                Dim pm As PropData = propGrid.Properties("Model")
                 pm.ComboBoxItems.Clear()
                 If BoundObject.Model IsNot Nothing Then
                     For Each solver In BoundObject.Model.Table.Models
@@ -461,7 +461,7 @@ Public MustInherit Class PumpTool : Implements ITool
                 End If
                 pm.UnboundValue = BoundObject.Model
                 pm = Nothing
-                propGrid.UpdateComboItems("UBOUND_Model")
+                propGrid.UpdateComboItems("Model")
         End Select
         propGrid.UpdateProperties(False)
     End Sub
@@ -496,6 +496,7 @@ Public MustInherit Class PumpTool : Implements ITool
                 Dim frmPumpCurve As New frmPumpOperationPoint(pump)
                 frmPumpCurve.Text = "Pump : " & pump.Name & ", Operation point on Characteristic curve"
                 Call frmPumpCurve.ShowDialog()
+                frmPumpCurve.Dispose()
         End Select
         Return undoChanges
     End Function
@@ -564,7 +565,9 @@ Public MustInherit Class PumpTool : Implements ITool
             End If
         End If
 
-        FiguresList.AddRange(DefaultPumpModel.GetModel2DFigures(document, Pumpapoint, RotationAngle, _Building.LengthUnit, FigureColor, FigureColor))
+        If DefaultPumpModel IsNot Nothing Then
+            FiguresList.AddRange(DefaultPumpModel.GetModel2DFigures(document, Pumpapoint, RotationAngle, _Building.LengthUnit, FigureColor, FigureColor))
+        End If
         Return FiguresList
     End Function
 
