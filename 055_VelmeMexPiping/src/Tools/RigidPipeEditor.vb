@@ -37,7 +37,7 @@ Namespace Tools
 		Friend Function GetAddRigidPipeChanges(PointLists As List(Of List(Of ConnectionPoint)), plines As List(Of Geometry.Polyline)) As IEnumerable(Of UndoableChange)
 
 			' The ends are read before the polylines may be reversed, and this overload never
-			' reverses the point lists.
+			' reverses the point lists, so the ends are swapped when the polylines are reversed.
 			Dim fromCPoint = PointLists.First.First
 			Dim toCPoint = PointLists.First.Last
 			' Both counters are passed ByRef, so the red and blue runs share one numbering. Pipes
@@ -46,6 +46,11 @@ Namespace Tools
 			Dim pipesCounter As Integer = building.CountElements(GetType(ConnectionPipe)) + 1
 			Dim pipeEndsCounter As Integer = building.CountElements(GetType(PipeFitting)) + 1
 			OptionallyInvertForPlumbing(PointLists, plines)
+			If TypeOf PointLists.Last.Last.TopMostElement Is ConnectionPipe AndAlso DirectCast(PointLists.Last.Last.TopMostElement, ConnectionPipe).IsDomesticFlow Then
+				Dim tmpCPoint = fromCPoint
+				fromCPoint = toCPoint
+				toCPoint = tmpCPoint
+			End If
 			Dim changes As New List(Of UndoableChange)
 			changes.AddRange(CreateRigidPipeSegmentsAndFittings(fromCPoint, toCPoint, plines(0), redPipeFluid, pipesCounter, pipeEndsCounter))
 			' Stop ends are added only when the far point has no element. The near end also gets
