@@ -27,22 +27,23 @@ Namespace Tools
                 ' keeps elevation order.
                 If aFloor <> building.ActiveFloor Then comboItems.Add(New ComboBoxIDItem(aFloor.NameAndElevation, aFloor.guid.ToString(), aFloor))
             Next
-            Dim dialog As New frmSelectFromList(promptTitle, comboItems, False, "Levels\level_16.png")
-            dialog.StartPosition = Windows.Forms.FormStartPosition.CenterParent
-            If UnitTestsUtil.InUnitTests Then
-                if UnitTestsMockedFloorSelection IsNot Nothing then
-                    Dim result as Floor = UnitTestsMockedFloorSelection 
-                    ' Cleared so the preset answers only one call; later calls fall back to the
-                    ' last floor.
-                    UnitTestsMockedFloorSelection = Nothing
-                    Return result
+            Using dialog As New frmSelectFromList(promptTitle, comboItems, False, "Levels\level_16.png")
+                dialog.StartPosition = Windows.Forms.FormStartPosition.CenterParent
+                If UnitTestsUtil.InUnitTests Then
+                    if UnitTestsMockedFloorSelection IsNot Nothing then
+                        Dim result as Floor = UnitTestsMockedFloorSelection 
+                        ' Cleared so the preset answers only one call; later calls fall back to the
+                        ' last floor.
+                        UnitTestsMockedFloorSelection = Nothing
+                        Return result
+                    Else
+                        Return building.Floors_SortedByElevation.Last()
+                    End If
                 Else
-                    Return building.Floors_SortedByElevation.Last()
+                    ' OK with nothing selected returns Nothing, the same as cancelling.
+                    If dialog.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso dialog.SelectedComboItems.Length > 0 Then Return DirectCast(dialog.SelectedComboItems(0).Tag, Floor)
                 End If
-            Else
-                ' OK with nothing selected returns Nothing, the same as cancelling.
-                If dialog.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso dialog.SelectedComboItems.Length > 0 Then Return DirectCast(dialog.SelectedComboItems(0).Tag, Floor)
-            End If
+            End Using
             Return nothing
         End Function        
         
