@@ -50,6 +50,7 @@ Public Class frmElementAccessories
 	Private _Doc As Drawings.Document
 	Private _lastAccFlow As ModelConnection.Directions
 	Private _lPreventRedraw As Boolean = False
+	Private _arrowCursor As Cursor = Nothing
 	Public Event DataChanged As IDataChanger.DataChangedEventHandler Implements IDataChanger.DataChanged
 
 
@@ -183,7 +184,7 @@ Public Class frmElementAccessories
 	Private Sub SetSelectedElement(element As Elements.IPipeConnectableElement, Optional SelectedLink As PipeLink = Nothing, Optional viewMatrix As Matrix = Nothing)
 		_viewMatrix = viewMatrix
 		_defaultLink = SelectedLink
-		_CalledForPipe = True
+		_CalledForPipe = False
 		Dim ae As Element = element
 		ae.UpdateGeometry(Nothing)
 
@@ -410,7 +411,12 @@ Public Class frmElementAccessories
 		Document.ActiveLayOut.BkColorEx = Color.White
 		Document.ShowUCSAxis = False
 
-		vd.SetCustomMousePointer(New Cursor(GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon()))
+		If _arrowCursor Is Nothing Then
+			Using bmp As Bitmap = GetIcon("cursors\black_arrow.png", -1).ToBitmap
+				_arrowCursor = New Cursor(bmp.GetHicon())
+			End Using
+		End If
+		vd.SetCustomMousePointer(_arrowCursor)
 
 		Dim DrawnPipesFromBothDirections As New List(Of ConnectionPipe)
 		Dim DrawnElements As New List(Of Element)
@@ -893,6 +899,7 @@ Public Class frmElementAccessories
 				If ActiveAssemblyList.Count > 0 Then
 					Dim msg As String = SimpleLocalization.L("Pipe accessories to current connection port shall be deleted", "Θα αντικατασταθεί η λίστα συναρμολόγησης στην τρέχουσα θύρα σύνδεσης"), caption As String = SimpleLocalization.L("Import from Library of Pipe Accessories Assembly Lists", "Εισαγωγή από Βιβλιοθήκη Λιστών Συναρμολόγησης Εξαρτημάτων Σωλήνα")
 					If MsgBox(msg, vbQuestion + vbCritical + vbYesNo, caption) = vbNo Then
+						dlg.Dispose()
 						Exit Sub
 					End If
 				End If
@@ -912,6 +919,8 @@ Public Class frmElementAccessories
 					pc = ActiveLink.Pipe.PipeRoute.Model.Port1
 				End If
 				ActiveAssemblyList.SizeAccessories(pc, True)
+				EnableDisableControls()
+				UpdateDrawing()
 			End If
 		End If
 		dlg.Dispose()
