@@ -224,8 +224,8 @@ Public Class pnlBuildingSummary
     End Sub
 
     Private Sub AutoSizeColumns()
-        GridZonesSummary.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None, True)
-        GridChecks.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.None, True)
+        GridZonesSummary.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.AllRowsInBand, True)
+        GridChecks.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.AllRowsInBand, True)
     End Sub
 
     Private Sub ExportToExcel()
