@@ -419,6 +419,22 @@ Public Class CoolingLoadPanel
     End Sub
 
     <TestMethod>
+    Public Sub ZonePsychrometry_SupplyAirFlowCarriesTheRoomSensibleLoad()
+        ' The supply air takes up the zone's sensible load at 1.23 W per L/s and K between room
+        ' and supply air.
+        ClickRoomTool()
+        ClickBoxPoints(0, 0, 10, 10)
+        prjh.CreateWeatherFileIfNeccessary()
+        ClickCoolingLoadRibbonTab()
+        ClickCoolingCalculateButton()
+        SelectTreeNode("CoolingLoadTree", GetTreeNodesFlattened("CoolingLoadTree").Single(Function(n) n.Name.EndsWith("#ZonePsychrometry")).Name)
+        Dim data = prjh.Flats.Single.PsychrometryData
+        Dim flowLs = VelmeMex.Units.UnitConverter.Convert(data.SAFlowRateCoolingFromPsychrometry, prjh.Units.Unit_AirFlowRate, VelmeMex.Units.m3_s) * 1000
+        Assert.IsTrue(data.RSH_Watt > 0)
+        Assert.AreEqual(data.RSH_Watt, 1.23 * flowLs * (data.RoomDBulbCooling - data.SATemperatureCoolingFromPsychrometry), 0.001 * data.RSH_Watt)
+    End Sub
+
+    <TestMethod>
     Public Sub ZoneHeatGainsAndCoolingLoads_SumOfItsRooms()
         ' The zone's 24-hour node shows the zone's table, each hour the sum of its two rooms.
         ClickRoomTool()
