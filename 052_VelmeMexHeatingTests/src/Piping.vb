@@ -435,6 +435,25 @@ Imports VectorDraw.Professional.vdObjects
 
     End Sub
 
+    ''' <summary>
+    ''' A double pipe that turns 45 degrees to the left: the fittings at the bend give the turn, 45,
+    ''' as for a turn to the right, from which the fitting picks its elbow.
+    ''' </summary>
+    <TestMethod()> Public Sub DoublePipe_LeftTurnOf45Degrees_FittingAngleIs45()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Abbreviations.ClickDoublePipeTool()
+        Dim start = manifold.GetFirstUnconnectedSecondaryPortsPairedPoint
+        Architectural.Tests.Abbreviations.Click(start)
+        Architectural.Tests.Abbreviations.Click(start.PolarUp(1))
+        Architectural.Tests.Abbreviations.Click(start.PolarUp(1).Polar(3 * System.Math.PI / 4, 1))
+        Architectural.Tests.Abbreviations.ClickContextMenuItem("Ολοκλήρωση", "Finish")
+        ' The supply and return bends lie a metre above the manifold's port; their lines are offset,
+        ' so each turns a little more or less than 45.
+        Dim bends = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of PipeFitting).Where(Function(f) f.ConnectedPipes.Count = 2 AndAlso f.Point.Y > start.Y + 0.5).ToList
+        Assert.AreEqual(2, bends.Count)
+        Assert.IsTrue(bends.All(Function(f) System.Math.Abs(f.Angle - 45) < 5), String.Join(", ", bends.Select(Function(f) f.Angle)))
+    End Sub
+
     <TestMethod()> Public Sub SinglePipeSystem3Radiators()
         Tests.Abbreviations.Reset()
         Dim frm = TestBed.Current.mainForm
