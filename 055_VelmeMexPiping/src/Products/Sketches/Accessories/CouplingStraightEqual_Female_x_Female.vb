@@ -158,7 +158,7 @@ Namespace Products.Sketches.Accessories
 		End Property
 
 		''' <summary>
-		''' A plain rectangle 2·L0 tall and (L2 − Pipe1_OD) / 2 wide. Example: L2 = 0.04, OD = 0.032
+		''' A plain rectangle L0 tall and (L2 − Pipe1_OD) / 2 wide. Example: L2 = 0.04, OD = 0.032
 		''' gives 0.004.
 		''' </summary>
 		Private ReadOnly Property Profile_PP_R_OD As Polyline
@@ -174,7 +174,7 @@ Namespace Products.Sketches.Accessories
 				'Tirando o perfil do Polyline
 				Dim P0 = Point.Zero		'Corresponde com a ponta do tubo
 
-				Dim P1 = P0.PolarUp(2 * Me.L0)
+				Dim P1 = P0.PolarUp(Me.L0)
 				Dim P2 = P1.PolarLeft((ExtOutDiam_E_of_Coupling - ExtInDiam_D_of_Pipe) / 2)
 				Dim P3 = P0.PolarLeft((ExtOutDiam_E_of_Coupling - ExtInDiam_D_of_Pipe) / 2)
 
