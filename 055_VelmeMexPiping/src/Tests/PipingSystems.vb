@@ -79,6 +79,19 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         ps2.CompatibleFittingTypes.ToList.ForEach(Sub(f) Assert.IsTrue(required.Contains(f)))
     End Sub
 
+    ''' <summary>
+    ''' A copper tee whose first connection is threaded is drawn, rather than leaving its fitting
+    ''' without figures.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub CopperTeeWithThreadedConnectionIsDrawn()
+        Dim table As New PipeAccessoryTable() With {.Modeler = PipeAccessoryTable.Modeler3D.CouplingTeePiece, .Connection1 = ModelConnection.Connections.Thread_Connection}
+        Dim tee As New PipeAccessoryModel() With {.PipeAccessoryTable = table, .DIM_L1 = 50}
+        tee.Port1.DNViewUnits = ModelConnection.PipeDNViewUnits.Cu_Steel_OD
+        tee.UpdateInformationModeler()
+        Assert.IsNotNull(tee.Modeler.GetAccessoryModel3DFigures(New VectorDraw.Professional.vdObjects.vdDocument(), VelmeMex.Drawings.ViewTypes3D.Render, System.Drawing.Color.Gray, False, 8))
+    End Sub
+
 
 End Class
 End Namespace
