@@ -92,6 +92,14 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         Assert.IsNotNull(tee.Modeler.GetAccessoryModel3DFigures(New VectorDraw.Professional.vdObjects.vdDocument(), VelmeMex.Drawings.ViewTypes3D.Render, System.Drawing.Color.Gray, False, 8))
     End Sub
 
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub DrainageCrossOutletIsItsOutletPort()
+        Dim table As New PipeAccessoryTable() With {.Modeler = PipeAccessoryTable.Modeler3D.CrossDrainagePolypropylene}
+        Dim cross As New PipeAccessoryModel() With {.PipeAccessoryTable = table}
+        cross.UpdateInformationModeler()
+        Assert.AreEqual(ModelConnection.Directions.Outlet, cross.Modeler.GetConnectionPort(ModelConnection.Directions.Outlet).FlowDirection)
+    End Sub
+
 
 End Class
 End Namespace
