@@ -569,6 +569,18 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub UFHPlateModel_ManifoldFirstUpdate_TracesRoutesTurningAtTheJunction()
+        ' A plate laid from a manifold, with two paths crossing at its centre: its first geometry update also gives the route
+        ' from the left entry that turns at the crossing and leaves at the top.
+        Dim model As New UFHPlateModel With {.Positioning = UFHPlateModel.Positionings.Manifold}
+        model.Paths.Add(New VelmeMex.Geometry.Polyline(New VelmeMex.Geometry.Vertex(-0.3, 0), New VelmeMex.Geometry.Vertex(0.3, 0)))
+        model.Paths.Add(New VelmeMex.Geometry.Polyline(New VelmeMex.Geometry.Vertex(-0.1, -0.3), New VelmeMex.Geometry.Vertex(0.1, 0.3)))
+        model.UpdateGeometry()
+        Assert.IsTrue(model.EntryPointPosiblePaths.Any(Function(p) p.FirstVertex.Distance2D(New VelmeMex.Geometry.Point(-0.3, 0)) < 0.001 AndAlso
+                                                          p.LastVertex.Distance2D(New VelmeMex.Geometry.Point(0.1, 0.3)) < 0.001))
+    End Sub
+
+    <TestMethod()>
     Public Sub frmSelectLibProducts()
         Dim domainCategories As List(Of Categories) = Manager.GetDomainCategories(VelmeMex.Products.Domain.Heating)
         ' One browse form is built per heating-domain category, so a constructor failure for
