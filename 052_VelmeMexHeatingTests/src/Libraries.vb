@@ -81,4 +81,19 @@ Imports VelmeMex.Tests
         Assert.AreEqual(0, saved.Countries(region).Single.Locations.Count)
     End Sub
 
+    ''' <summary>
+    ''' A project's copy of a library accessory family, updated from the library, moves the project's radiator control settings onto the library's family.
+    ''' </summary>
+    <TestMethod()> Public Sub UpdateAccessoriesFromLibrary_RadiatorSettingsTakeTheNewFamily()
+        Dim project As New Global.VelmeMex.Heating.HeatingProject("UpdateAccessories", "")
+        Dim [lib] = Manager.Instance.GetCachedLibrary(Categories.PipeAccessories, Global.VelmeMex.Libraries.LibraryType.NonCorporate, project.Units)
+        Dim family = [lib].Tables.First(Function(t) t.Models.Count > 0)
+        Dim table = CType(Global.VelmeMex.Reflection.CopyUtil.GetCopy(family), Global.VelmeMex.Piping.Products.PipeAccessoryTable)
+        table.guid = family.guid
+        project.PipeAccessories.Add(table)
+        project.RadiatorSettings.ThermostaticHead = CType(table.Models(0), Global.VelmeMex.Piping.Products.PipeAccessoryModel)
+        project.UpdateAllAccessoriesFromLibrary()
+        Assert.AreSame(family, project.RadiatorSettings.ThermostaticHead.PipeAccessoryTable)
+    End Sub
+
 End Class
