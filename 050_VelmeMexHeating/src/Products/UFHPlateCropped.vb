@@ -152,9 +152,9 @@ Namespace Products
                 Next
 
                 For Each Junction In Me.OriginalModel.Junctions
-                    ' This runs once per area against the merged outline, so with N areas a
-                    ' junction inside it is added N times.
-                    If Me._CropPolyline.Includes(Junction) Then Me._Junctions.Add(Junction)
+                    ' This runs once per area against the merged outline, so a junction inside it
+                    ' is added only the first time.
+                    If Me._CropPolyline.Includes(Junction) AndAlso Not Me._Junctions.Contains(Junction) Then Me._Junctions.Add(Junction)
                 Next
 
             Next
