@@ -288,14 +288,17 @@ Public Class HydronicTree
 																				  OrderBy(Function(pr) Integer.Parse(pr.FromConnectionPort.Name.Substring(1))).ToList
 		For Each pr As Piping.Elements.PipeRoute In orderedPipeRoutes
 			' A subnode is kept when the route starts at it, ends at it or passes through it.
-			' Subnodes matched by no sorted route are left out of the drawing order, and a
-			' subnode matched by several routes is added once per route.
+			' A subnode matched by several routes is added once, at its first route, and
+			' subnodes matched by no sorted route follow in tree order.
 			For Each Subnode As TreeNode(Of HydronicTree.NodeData) In node.SubNodes
 				If pr.FromElement.Guid = Subnode.Payload.Element.Guid OrElse pr.ToElement.Guid = Subnode.Payload.Element.Guid OrElse
 				   pr.LoopElements.Select(Function(e) DirectCast(e, Architectural.Elements.Element).Guid).Contains(Subnode.Payload.Element.Guid) Then
-					ordered.Add(Subnode)
+					If Not ordered.Contains(Subnode) Then ordered.Add(Subnode)
 				End If
 			Next
+		Next
+		For Each Subnode As TreeNode(Of HydronicTree.NodeData) In node.SubNodes
+			If Not ordered.Contains(Subnode) Then ordered.Add(Subnode)
 		Next
 		Return ordered
 	End Function
