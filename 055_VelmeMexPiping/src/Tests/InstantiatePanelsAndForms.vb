@@ -48,6 +48,23 @@ Namespace Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A family added with "Add to favorites" is chosen on the favorites tab by selecting its row.
+    ''' </summary>
+    <TestMethod>
+    Public Sub frmSelectAccessory_ReturnsTheSelectedFavorite()
+        Using dialog = New Products.UI.frmSelectAccessory(New Units())
+            dialog.Show()
+            Dim tree = CType(dialog.Controls.Find("MyTree", True).Single, System.Windows.Forms.TreeView)
+            Dim family = WindowsForms.Treeview.GetAllNodes(tree).Last(Function(n) TypeOf n.Tag Is Products.PipeAccessoryTable)
+            family.Checked = True
+            CType(dialog.Controls.Find("btnΑddToFavorites", True).Single, System.Windows.Forms.Button).PerformClick()
+            Dim grid = CType(dialog.Controls.Find("DBGridFavorites", True).Single, Infragistics.Win.UltraWinGrid.UltraGrid)
+            grid.Rows.Single(Function(r) r.ListObject.Reference Is family.Tag).Selected = True
+            CollectionAssert.Contains(dialog.SelectedAccessories, family.Tag)
+        End Using
+    End Sub
+
     <TestMethod>
     Public Sub pnlPipingSystems()
         Dim systemsPanel = New UI.pnlPipingSystems(Abbreviations.prji)
