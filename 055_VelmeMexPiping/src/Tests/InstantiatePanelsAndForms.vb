@@ -65,6 +65,19 @@ Namespace Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The ports panel of a manifold family shown before any model is chosen: its render-mode
+    ''' buttons leave the empty view as it is.
+    ''' </summary>
+    <TestMethod>
+    Public Sub pnlManifoldPorts_RenderModeWithoutModel()
+        Using panel = New Products.UI.pnlManifoldPorts("", Products.UI.pnlManifoldPorts.PortTypes.Primary, "TabLibProducts", New Units())
+            Dim view = CType(panel.Controls.Find("VDPorts", True).Single, VectorDraw.Professional.Control.VectorDrawBaseControl)
+            Assert.IsNotNull(view.ActiveDocument)
+            CType(panel.Controls.Find("vdToolstrip", True).Single, System.Windows.Forms.ToolStrip).Items("Wireframe").PerformClick()
+        End Using
+    End Sub
+
     <TestMethod>
     Public Sub pnlPipingSystems()
         Dim systemsPanel = New UI.pnlPipingSystems(Abbreviations.prji)
