@@ -100,8 +100,7 @@ Namespace Libraries
                 End Select
             End Get
             Set(value As String)
-                ' A language not listed here stores nothing, so a later read returns the English
-                ' value instead.
+                ' A language not listed here writes the English name, the one a later read returns.
                 Select Case Application.Current.Language.ToLowerInvariant
                     Case "greek" : NameGreek = value
                     Case "english" : NameEnglish = value
@@ -124,6 +123,7 @@ Namespace Libraries
                     Case "spanish" : NameSpanish = value
                     Case "swedish" : NameSwedish = value
                     Case "turkish" : NameTurkish = value
+                    Case Else : NameEnglish = value
                 End Select
             End Set
         End Property
