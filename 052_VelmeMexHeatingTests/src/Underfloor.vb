@@ -591,4 +591,17 @@ Public Class Underfloor
       Assert.AreEqual(2, (From u As UnderfloorCircuit In bld.Elements.OfType(Of UnderfloorCircuit)() Select u).Count)
    End Sub
 
+   <TestMethod>
+   Public Sub FloorCoverNamedInBulgarian_KeepsItsName()
+      ' Under a language the cover lists no name for, the name given is kept as its English one.
+      Dim language = VelmeMex.Applications.Application.Current.Language
+      VelmeMex.Applications.Application.Current.Language = "Bulgarian"
+      Try
+         Dim cover As New VelmeMex.Heating.Libraries.FloorHeatingCover("Parquet 15 mm", 0.1)
+         Assert.AreEqual("Parquet 15 mm", cover.NameEnglish)
+      Finally
+         VelmeMex.Applications.Application.Current.Language = language
+      End Try
+   End Sub
+
 End Class
