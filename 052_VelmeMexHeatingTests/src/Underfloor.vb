@@ -604,4 +604,17 @@ Public Class Underfloor
       End Try
    End Sub
 
+   <TestMethod>
+   Public Sub FloorSystemNamedInBulgarian_KeepsItsName()
+      ' As the cover: a system named under a language it lists no name for keeps the name.
+      Dim language = VelmeMex.Applications.Application.Current.Language
+      VelmeMex.Applications.Application.Current.Language = "Bulgarian"
+      Try
+         Dim system As New VelmeMex.Heating.Libraries.FloorHeatingSystem With {.Name = "Wet screed, tiles"}
+         Assert.AreEqual("Wet screed, tiles", system.NameEnglish)
+      Finally
+         VelmeMex.Applications.Application.Current.Language = language
+      End Try
+   End Sub
+
 End Class
