@@ -607,17 +607,17 @@ Namespace Tools
 						previousRoom = CType(Element, FanCoilUnit).Room
 					End If
 					
-					' A room change is recorded only when the emitter's new point is inside a room, the
-					' element already had one, and the two differ. The previous room wraps an
+					' A room change is recorded only when the emitter's new point is inside a room that
+					' differs from the previous one, or the element had none. The previous room wraps an
 					' architectural room, so the comparison is against ArchRoom, and
 					' Project.GetRoom maps the new one back. Dropping outside every room keeps the
 					' old room.
-					If currentRoom IsNot Nothing AndAlso previousRoom IsNot Nothing AndAlso currentRoom IsNot previousRoom.ArchRoom Then
+					If currentRoom IsNot Nothing AndAlso (previousRoom Is Nothing OrElse currentRoom IsNot previousRoom.ArchRoom) Then
 						Msg = MyStrings("Msg_ElementMovedTo", Element.Name)
 						' The flat is named in the message only when it differs from the previous
 						' room's flat.
 						If currentRoom.Flat IsNot Nothing Then
-							If currentRoom.Flat IsNot previousRoom.ArchRoom.Flat Then
+							If currentRoom.Flat IsNot previousRoom?.ArchRoom.Flat Then
 								Msg &= " " & MyStrings("Msg_Flat", currentRoom.Flat.Name) & ","
 							End If
 						End If
