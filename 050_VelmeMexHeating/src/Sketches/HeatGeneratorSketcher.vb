@@ -106,8 +106,7 @@ Namespace Sketches
             ' Outdoor unit legend.
             '
             sketch2D.Figures.AddRange(Drawings.CommonSketches.GetLegendFigures(document, hGen.LegendPoint, hGen.Name, hGen.LegendContents, hGen.LegendTextHeightFinal, hGen.LegendWidth, angle, legendTextColor, False))
-            ' This leader takes the legend text colour, while the indoor leader below takes
-            ' penColor.
+            ' This leader and the indoor leader below take the legend text colour.
             sketch2D.Figures.AddRange(GetConnectionLineFromElementToLegend(document, hGen, legendTextColor))
             '
             ' Indoor unit legend in case of split system and legend is visible.
@@ -121,7 +120,7 @@ Namespace Sketches
                         angle = Geometry.Angle.DToR(hpump.IndoorLegendAngle, False)
                         'indoor Unit
                         sketch2D.Figures.AddRange(Drawings.CommonSketches.GetLegendFigures(document, hpump.IndoorLegendPoint, hpump.Name, hpump.IndoorLegendContents, hpump.IndoorLegendTextHeightFinal, hpump.IndoorLegendWidth, angle, legendTextColor, False))
-                        sketch2D.Figures.AddRange(GetConnectionLineFromIndoorHeatPumpToLegend(document, hpump, penColor))
+                        sketch2D.Figures.AddRange(GetConnectionLineFromIndoorHeatPumpToLegend(document, hpump, legendTextColor))
                     End If
                 End If
             End If
