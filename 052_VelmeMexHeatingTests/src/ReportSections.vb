@@ -58,6 +58,16 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         Assert.IsFalse(report.BreakToBufferTank)
     End Sub
 
+    ''' <summary>A boiler whose only radiator is not yet piped lists no branches instead of failing.</summary>
+    <TestMethod()> Public Sub BranchesSourceToEmitter_UnpipedRadiatorListsNoBranches()
+        AddWallhungBoiler(0, 0)
+        AddRadiator(3, 0)
+        Dim report As New VelmeMex.Heating.Reports.ListOfBranchesSourceToEmitter(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), prjh)
+        report.FillContent()
+        Dim texts = report.Content.Elements.OfType(Of VelmeMex.Documents.Table).Last.Cells.Select(Function(c) c.ToString).ToList
+        CollectionAssert.Contains(texts, VelmeMex.Applications.SimpleLocalization.L("No source-to-emitter branches found", "Δεν βρέθηκαν κλάδοι από πηγές έως εκπομπούς"))
+    End Sub
+
     ''' <summary>The Reports tab's cover holds the project's name, description and engineer.</summary>
     <TestMethod()> Public Sub Cover_HoldsTheProjectsData()
         prjh.Description = "Two flats"
