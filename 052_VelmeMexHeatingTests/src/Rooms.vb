@@ -248,4 +248,30 @@ Imports VelmeMex.Applications
 		Assert.AreSame(living, diffusers(0).Room.ArchRoom)
 		Assert.AreSame(kitchen, diffusers(1).Room.ArchRoom)
 	End Sub
+
+	''' <summary>
+	''' A radiator placed outside every room takes the room it is dragged into.
+	''' </summary>
+	<TestMethod()> Sub DragRoomlessRadiatorIntoARoom_TakesThatRoom()
+		Dim living = Architectural.Tests.Abbreviations.AddRoom(New Geometry.Point(0, 0, 0, -1, -1))
+		Dim rad = Abbreviations.AddRadiator(7.5, 1.1)
+		Abbreviations.ClickArrowTool()
+		Abbreviations.Click(New Geometry.Point(rad.Point), Keys.None)
+		Architectural.Tests.Abbreviations.ClickAndDrag(New Geometry.Point(rad.Point), rad.Point.PolarLeft(5))
+		Assert.AreSame(living, rad.Room?.ArchRoom)
+	End Sub
+
+	''' <summary>
+	''' An air diffuser placed outside every room takes the room it is dragged into.
+	''' </summary>
+	<TestMethod()> Sub DragRoomlessAirDiffuserIntoARoom_TakesThatRoom()
+		Dim living = Architectural.Tests.Abbreviations.AddRoom(New Geometry.Point(0, 0, 0, -1, -1))
+		Abbreviations.ClickAirDiffuserCeilingSupplyTool()
+		Architectural.Tests.Abbreviations.Click(7.5, 2.5)
+		Dim diffuser = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.AirDiffuser).Single
+		Abbreviations.ClickArrowTool()
+		Abbreviations.Click(New Geometry.Point(diffuser.Point), Keys.None)
+		Architectural.Tests.Abbreviations.ClickAndDrag(New Geometry.Point(diffuser.Point), diffuser.Point.PolarLeft(5))
+		Assert.AreSame(living, diffuser.Room?.ArchRoom)
+	End Sub
 End Class
