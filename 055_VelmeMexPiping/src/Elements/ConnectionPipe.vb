@@ -1430,7 +1430,7 @@ Namespace Elements
                 Dim lGrips As New List(Of Architectural.Elements.aPoint)
                 'First: Tag text
                 If TagTextVisible AndAlso Not String.IsNullOrWhiteSpace(TagText.Trim) Then
-                    lGrips.Add(New Architectural.Elements.aPoint(TagPoint, Me, Architectural.Elements.aPoint.PointType.TextInsertion))
+                    lGrips.Add(New Architectural.Elements.aPoint(TagPoint, Me, Architectural.Elements.aPoint.PointType.TagText))
                 End If
 
                 Dim lpl3D = Polyline
