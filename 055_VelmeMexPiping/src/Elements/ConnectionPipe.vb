@@ -1799,15 +1799,16 @@ Namespace Elements
         <LocalizedNames("Show tag ?", "Δείξε ετικέτα ?")>
         Public Property TagTextVisible As Boolean
             Get
-                ' In ToAllPipeRoutes mode the tag is forced visible and its box is built on first
-                ' read. This getter can therefore run UpdateGeometry. NonePipeRoute hides it; any
-                ' other mode falls through to the per-pipe value.
+                ' In ToAllPipeRoutes mode the tag is visible once placed (a point at the origin is
+                ' not placed, as PipeSketcher draws it) and its box is built on first read. This getter
+                ' can therefore run UpdateGeometry. NonePipeRoute hides it; any other mode falls
+                ' through to the per-pipe value.
                 Select Case Project.PipeSettings.PipeRouteTagEnum
                     Case PipeSettings.ProjectShowPipeRouteTag.ToAllPipeRoutes
                         If TagBoundingBox Is Nothing Then
                             UpdateGeometry()
                         End If
-                        Return True
+                        Return Not (TagPoint.X = 0 AndAlso TagPoint.Y = 0)
                     Case PipeSettings.ProjectShowPipeRouteTag.NonePipeRoute
                         Return False
                 End Select
