@@ -329,6 +329,30 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreNotEqual(before, after)
     End Sub
 
+    <TestMethod> Public Sub ElevatePipe_TwoPipesInOneCommand_NameEachNewElementOnce()
+        TestInitialize()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Dim radiator = Abbreviations.AddRadiator(2, 2)
+        Abbreviations.ClickDoublePipeTool()
+        ' The middle click makes a bend, so a level pipe meets another level pipe there and
+        ' raising it adds a fitting and a riser.
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+        Architectural.Tests.Abbreviations.Click(0.4, 1.5)
+        Architectural.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+        Dim levelPipes = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().Where(Function(p) Not p.HasVerticalSegment).OrderByDescending(Function(p) p.Length)
+        Dim warmPipe = levelPipes.First(Function(p) p.PipeFluid = PipeRunningFluid.Warm)
+        Dim returnPipe = levelPipes.First(Function(p) p.PipeFluid <> PipeRunningFluid.Warm)
+
+        ' The elevate command raises a pipe and then its twin by these two calls, before either
+        ' change is applied.
+        Dim handler As New VelmeMex.Piping.Tools.PipeToolHandlers.ElevatePipeHandler(Abbreviations.ClickSinglePipeTool())
+        Dim changes = handler.ElevatePipe(warmPipe, -0.5).Concat(handler.ElevatePipe(returnPipe, -0.5))
+
+        Dim newNames = changes.Where(Function(c) c.ChangeType = Undo.UndoableChange.ChangeTypes.AddObject).Select(Function(c) CType(c.DataObject, Architectural.Elements.Element).Name).ToList
+        Assert.AreEqual(4, newNames.Count)
+        CollectionAssert.AllItemsAreUnique(newNames)
+    End Sub
+
     <TestMethod> Public Sub ConnectionPointsOfElementsAndPipes()
         TestInitialize()
 
