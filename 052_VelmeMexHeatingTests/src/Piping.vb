@@ -353,6 +353,31 @@ Imports VectorDraw.Professional.vdObjects
         CollectionAssert.AllItemsAreUnique(newNames)
     End Sub
 
+    <TestMethod> Public Sub SplitPipe_LevelFlexiblePipe_KeepsTheNewVertexAtItsElevation()
+        TestInitialize()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Dim radiator = Abbreviations.AddRadiator(2, 2)
+        Abbreviations.ClickDoublePipeTool()
+        VelmeMex.Tests.Abbreviations.ClickSelectRibbonComboItem("DoublePipingSystem", Abbreviations.prjh.PipeSettings.PipingSystems.First(Function(p) p.IsRigid = False))
+        ' The run between the risers lies 0.3 above the floor.
+        CType(Architectural.Tests.Abbreviations.pnl.ActiveTool, VelmeMex.Piping.Tools.DoublePipeTool).CurrentElevation = 0.3
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+        Architectural.Tests.Abbreviations.Click(radiator.GetUnconnectedDoublePipeConnectionPoint)
+        Dim pipes = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of Elements.ConnectionPipe)().ToList
+        Dim pipe = pipes.OrderByDescending(Function(p) p.Polyline.Length).First
+        Assert.AreEqual(Elements.ConnectionPipe.PipeMaterials.Flexible, pipe.Material)
+        Dim before = pipes.SelectMany(Function(p) p.Polyline.Vertexes).ToList
+
+        Architectural.Tests.Abbreviations.ClickArrowTool()
+        Architectural.Tests.Abbreviations.pnl.SetSelected(pipe)
+        Tests.Abbreviations.ClickRibbonButton("SplitPipeBtn")
+        ' The click may snap to the return pipe beside it instead; both lie at 0.3.
+        Architectural.Tests.Abbreviations.Click(pipe.Polyline.FirstSegment.MidPoint)
+
+        Dim added = pipes.SelectMany(Function(p) p.Polyline.Vertexes).Single(Function(v) Not before.Any(Function(b) b Is v))
+        VelmeMex.Tests.Util.AssertDoublesAreEqual(0.3, CType(added, Point).Z)
+    End Sub
+
     <TestMethod> Public Sub ConnectionPointsOfElementsAndPipes()
         TestInitialize()
 
