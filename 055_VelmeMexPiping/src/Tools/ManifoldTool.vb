@@ -564,14 +564,14 @@ Public MustInherit Class ManifoldTool
             ' After a table change the model list is refilled from the new table, and the current
             ' model is shown when one is set.
             Case "unbound_modeltable"
-                With propGrid.Properties("UNBOUND_Model")
+                With propGrid.Properties("Model")
                     .ComboBoxItems.Clear()
                     If boundObject.ModelTable IsNot Nothing Then
                         .ComboBoxItems.AddRange(boundObject.ModelTable.Models.Select(Function(m) New XComboItem(m.Name, m)))
                         .UnboundValue = boundObject.Model
                     End If
                 End With
-                propGrid.UpdateComboItems("UNBOUND_Model")
+                propGrid.UpdateComboItems("Model")
             Case "unbound_model"
         End Select
 
