@@ -1225,7 +1225,7 @@ Namespace Tools
 
                 Case "ubound_modeltable", "modelselection"
                     'update combobox items with each table's models
-                    With propGrid.Properties("UBOUND_Model")
+                    With propGrid.Properties("PipeRoute.Model")
                         .ComboBoxItems.Clear()
                         If model IsNot Nothing Then
                             For Each mod1 As Model In model.Table.Models
@@ -1235,10 +1235,10 @@ Namespace Tools
                         End If
                     End With
                     propGrid.UpdateProperties(False)
-                    propGrid.UpdateComboItems("UBOUND_Model")
+                    propGrid.UpdateComboItems("PipeRoute.Model")
 
                 Case "ubound_pipingsystem"
-                    With propGrid.Properties("UBOUND_Model")
+                    With propGrid.Properties("PipeRoute.Model")
                         .ComboBoxItems.Clear()
                         If model IsNot Nothing Then
                             For Each mod1 As Model In model.Table.Models
@@ -1248,7 +1248,7 @@ Namespace Tools
                         End If
                     End With
                     propGrid.UpdateProperties(False)
-                    propGrid.UpdateComboItems("UBOUND_Model")
+                    propGrid.UpdateComboItems("PipeRoute.Model")
 
             End Select
         End Sub
