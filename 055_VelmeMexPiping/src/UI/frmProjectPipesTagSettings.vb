@@ -136,15 +136,16 @@ Public Class frmProjectPipesTagSettings
     ''' through _Controls.
     ''' </summary>
     Private Sub Button_TextColor_Click(sender As Object, e As EventArgs) Handles Button_TextColor.Click
-        Dim colorDialog As New ColorDialog With {.Color = DirectCast(sender, Button).BackColor}
-        If colorDialog.ShowDialog() = DialogResult.OK Then
-            DirectCast(sender, Button).BackColor = colorDialog.Color
-            Dim vcmds As New List(Of UndoableChange)
-            Select Case True
-                Case sender Is Me.Button_TextColor
-                    _Project.PipeSettings.TagTextColor = colorDialog.Color
-            End Select
-        End If
+        Using colorDialog As New ColorDialog With {.Color = DirectCast(sender, Button).BackColor}
+            If colorDialog.ShowDialog() = DialogResult.OK Then
+                DirectCast(sender, Button).BackColor = colorDialog.Color
+                Dim vcmds As New List(Of UndoableChange)
+                Select Case True
+                    Case sender Is Me.Button_TextColor
+                        _Project.PipeSettings.TagTextColor = colorDialog.Color
+                End Select
+            End If
+        End Using
     End Sub
     ''' <summary>
     ''' Asks first and does nothing on No. On Yes it recalculates the tag insertion point of every
