@@ -17,6 +17,8 @@ Public Class frmPumpOperationPoint
 
     Dim _RenderMode As Drawings.ViewTypes3D = Drawings.ViewTypes3D.RenderShade3D2
 
+    Private Shared _ArrowCursor As System.Windows.Forms.Cursor
+
     Public Sub New(ByVal Pump As Elements.Pump)
         INITIALIZECOMPONENT()
         _xControls = New XControls.XControlList(Me, "Heating\frmPumpOperationPoint", False)
@@ -51,7 +53,12 @@ Public Class frmPumpOperationPoint
             vd.ActiveDocument.EnableAutoGripOn = False
             vd.ActiveDocument.ActiveLayOut.BkColorEx = Color.White
             vd.ActiveDocument.ShowUCSAxis = False
-            vd.SetCustomMousePointer(New System.Windows.Forms.Cursor(Global.VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon))
+            If _ArrowCursor Is Nothing Then
+                Using bmp As System.Drawing.Bitmap = Global.VelmeMex.Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap
+                    _ArrowCursor = New System.Windows.Forms.Cursor(bmp.GetHicon)
+                End Using
+            End If
+            vd.SetCustomMousePointer(_ArrowCursor)
             first = True
         End If
         ' Clear the model first, or each redraw stacks a new chart over the old one.
