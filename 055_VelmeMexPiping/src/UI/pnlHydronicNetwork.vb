@@ -43,6 +43,7 @@ Public Class pnlHydronicNetwork
     Protected WithEvents _Controls As XControlList
 
     Private _Doc As VelmeMex.Drawings.Document
+    Private _ArrowCursor As Cursor
     Dim _ToolSet As WindowsForms.Toolsets.Toolset
 
 #End Region
@@ -183,6 +184,7 @@ Public Class pnlHydronicNetwork
             Case "checknodes".ToLowerInvariant
                 Dim lCheckNodes As New frmNodesModel(_Project, Nothing)
                 lCheckNodes.ShowDialog()
+                lCheckNodes.Dispose()
 
 
             Case "dimensionsettings".ToLowerInvariant
@@ -201,6 +203,7 @@ Public Class pnlHydronicNetwork
                 ' the undone state.
                 _xpGrid.UpdateProperties(False, False)
                 UpdateDrawings(True)
+                UpdatePropGrid()
             Case "producepdf".ToLowerInvariant, "producertf".ToLowerInvariant
                 GetReport()
             Case Else
@@ -384,7 +387,12 @@ Public Class pnlHydronicNetwork
         vdHydronic.ActiveDocument.EnableAutoGripOn = False
         vdHydronic.ActiveDocument.ActiveLayOut.BkColorEx = Color.White
         vdHydronic.ActiveDocument.ShowUCSAxis = False
-        vdHydronic.SetCustomMousePointer(New Cursor(Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap.GetHicon))
+        If _ArrowCursor Is Nothing Then
+            Using lBitmap = Imaging.Utils.GetIcon("cursors\black_arrow.png", -1).ToBitmap
+                _ArrowCursor = New Cursor(lBitmap.GetHicon)
+            End Using
+        End If
+        vdHydronic.SetCustomMousePointer(_ArrowCursor)
 
         ' _Doc is created in the Load handler, so this call needs Load to have run first. A
         ' Nothing lRootNode draws the whole project tree, which is what the warning messages above
