@@ -144,8 +144,9 @@ Namespace UI
             Select Case c
                 Case "afterundo", "afterredo"
 
-                    ' Undo and redo refresh only the bound controls here.
+                    ' Undo and redo refresh the bound controls, then unbound visibility.
                     Me.UpdateControls()
+                    UpdateUnboundControls()
                 Case Else
             End Select
             ' Returns True for every command, including ones it ignores.
