@@ -188,7 +188,7 @@ Public Class pnlPipingSystems
     ''' language.
     ''' </summary>
     Sub Localize(Language As String) Implements ILocalizable.Localize
-        _pipingSystemStrings = ResourceFiles.LoadLocalizedObjectInfo("Heating.PipingSystem", Application.Current.Language)
+        _pipingSystemStrings = ResourceFiles.LoadLocalizedObjectInfo("Heating.PipingSystem", Language)
         XControls.Localize(Language)
         XControls.CurrentUnits = _Units.GetUnitDescriptions(False)
         UnitsFunctions.ChangeUnitLabelsToProjectUnits(_Units, Me)
@@ -312,6 +312,7 @@ Public Class pnlPipingSystems
             _TreeView = root.TreeView
             _RootNode = root
             AddHandler _TreeView.AfterSelect, AddressOf TreeView_AfterSelect 'used to handle duplicate lunch of the forms
+            AddHandler _TreeView.AfterLabelEdit, AddressOf TreeView_AfterLabelEdit
             'add icons to imagelist
             If _TreeView.ImageList IsNot Nothing Then
                 _TreeView.ImageList.Images.Add("PSystemFolder", Utils.GetImage("Common\AccessoriesFolder.png"))
@@ -479,6 +480,11 @@ Public Class pnlPipingSystems
                 DeleteSystem()
             Case "setdefaultpsystem", cmnuPSysSetAsDefault.Name.ToLowerInvariant
                 SetSystemAsDefault()
+            Case "rename"
+                If _TreeView IsNot Nothing AndAlso _TreeView.SelectedNode IsNot Nothing Then
+                    _TreeView.LabelEdit = True
+                    _TreeView.SelectedNode.BeginEdit()
+                End If
         End Select
         Return True
     End Function
@@ -602,7 +608,8 @@ Public Class pnlPipingSystems
         ' system still used. The first check that fails stops the delete with a message.
         If ActivePSystem Is ActiveProject.PipeSettings.DefaultRigidPipingSystem _
             Or ActivePSystem Is ActiveProject.PipeSettings.DefaultFlexiblePipingSystem _
-            Or ActivePSystem Is ActiveProject.PipeSettings.DefaultFlexibleAluminiumDuctPipingSystem Then
+            Or ActivePSystem Is ActiveProject.PipeSettings.DefaultFlexibleAluminiumDuctPipingSystem _
+            Or ActivePSystem Is ActiveProject.PipeSettings.DefaultDrainagePipingSystem Then
             MsgBox(MyStrings("Msg_CannotDeleteDefault", ActivePSystem.Name), MsgBoxStyle.Exclamation, title)
             Exit Sub
         End If
