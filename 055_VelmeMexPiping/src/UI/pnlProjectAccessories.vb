@@ -175,6 +175,7 @@ Public Class pnlProjectAccessories
                     undoCmd = GetAddAccessoriesCommand(frmGetAccessories.SelectedAccessories)
 
                     If undoCmd Is Nothing Then
+                        frmGetAccessories.Dispose()
                         Return False
                     End If
 
@@ -233,7 +234,9 @@ Public Class pnlProjectAccessories
                     Dim libraryFamily As PipeAccessoryTable = accLib.GetTable(projectAccessory.guid)
 
                     If libraryFamily IsNot Nothing Then
-                        ChangedProjectAccessories.Add(New TSystem.Tuple(Of PipeAccessoryTable, PipeAccessoryTable)(projectAccessory, libraryFamily))
+                        Dim familyCopy As PipeAccessoryTable = Reflection.CopyUtil.GetCopy(libraryFamily)
+                        familyCopy.guid = libraryFamily.guid
+                        ChangedProjectAccessories.Add(New TSystem.Tuple(Of PipeAccessoryTable, PipeAccessoryTable)(projectAccessory, familyCopy))
                     End If
                 Next
 
@@ -310,6 +313,10 @@ Public Class pnlProjectAccessories
             Return
 
         End If
+
+        Dim familyCopy As PipeAccessoryTable = Reflection.CopyUtil.GetCopy(libraryFamily)
+        familyCopy.guid = libraryFamily.guid
+        libraryFamily = familyCopy
 
         Dim Changes = New List(Of UndoableChange)
 
