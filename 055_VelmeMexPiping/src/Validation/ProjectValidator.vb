@@ -94,10 +94,11 @@ Namespace Validation
       For Each cpWithoutRoute In CPsNotWithRoute
         project.Building.Elements.Remove(cpWithoutRoute)
       Next
-      ' Any fitting connected to at least one removed pipe is removed, including fittings that
-      ' also connect other pipes.
+      ' A fitting connected to at least one removed pipe is removed only when all of its
+      ' connected pipes were removed.
       Dim nodesWithoutCPs = project.Building.Elements.OfType(Of PipeFitting).
-        Where(Function(f) CPsNotWithRoute.Any(Function(pipe) f.ConnectedPipes.Contains(pipe))).ToList
+        Where(Function(f) CPsNotWithRoute.Any(Function(pipe) f.ConnectedPipes.Contains(pipe)) AndAlso
+          f.ConnectedPipes.All(Function(pipe) CPsNotWithRoute.Any(Function(cp) cp Is pipe))).ToList
       project.Building.Elements.RemoveRange(nodesWithoutCPs)
 
     End Sub
