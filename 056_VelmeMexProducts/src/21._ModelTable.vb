@@ -906,7 +906,8 @@ Public MustInherit Class ModelTable
     Public Sub CreateImageFilesFromBase64(FolderPath As String, Optional ClearBase64Data As Boolean = True)
         ' With no embedded data this loads the file named by Image and so copies it into
         ' FolderPath.
-        If ImageBitmap IsNot Nothing Then
+        Dim Img = ImageBitmap
+        If Img IsNot Nothing Then
             ' Keeps the file name of the current path. With no path, a new GUID string without an
             ' extension becomes the name.
             Dim Filename = System.Guid.NewGuid.ToString
@@ -918,15 +919,17 @@ Public MustInherit Class ModelTable
                 ' Image is repointed and the base64 data cleared only after Save succeeds. Any
                 ' exception is swallowed and leaves both unchanged, and the caller is never told.
                 System.IO.Directory.CreateDirectory(FolderPath)
-                ImageBitmap.Save(Path)
+                Img.Save(Path)
                 Image = Path
                 If ClearBase64Data Then
                     _ImageB64.Value = ""
                 End If
             Catch ex As Exception
             End Try
+            Img.Dispose()
         End If
-        If DimensionDrawingBitmap IsNot Nothing Then
+        Dim DrawingImg = DimensionDrawingBitmap
+        If DrawingImg IsNot Nothing Then
             ' Same naming rule as for the main image.
             Dim Filename = System.Guid.NewGuid.ToString
             If DimensionDrawing <> "" Then
@@ -937,13 +940,14 @@ Public MustInherit Class ModelTable
                 ' Same order as for the main image: the path and base64 data change only after a
                 ' successful Save.
                 System.IO.Directory.CreateDirectory(FolderPath)
-                DimensionDrawingBitmap.Save(Path)
+                DrawingImg.Save(Path)
                 DimensionDrawing = Path
                 If ClearBase64Data Then
                     _DimensionDrawingB64.Value = ""
                 End If
             Catch ex As Exception
             End Try
+            DrawingImg.Dispose()
         End If
     End Sub
 
