@@ -33,6 +33,8 @@ Namespace Pricing
                 Case CType(9999, LibraryType)
                     Me.Filename = VelmeMex.Applications.Application.Current.Folders.UserLibrariesFolder("products_pricing_catalogue.lib")
             End Select
+            Dim opened As Boolean = System.IO.File.Exists(Me.Filename)
+            If opened Then ObjectLibrary.Open(Me)
             Dim saveFile As Boolean = _pci.AddGenericSupplier()
             ' The call is placed before Or so it always runs. It returns True when it added
             ' anything.
@@ -41,11 +43,13 @@ Namespace Pricing
             ' the file exists before Open.
             If saveFile Or (Not System.IO.File.Exists(Me.Filename) And type = 9999) Then Me.Save()
 
-            ' The defaults are now in the file. The lists are emptied before Open reads it back.
-            _Suppliers.Clear()
-            _Items.Clear()
-            _DefaultCategorySuppliers.Clear()
-            ObjectLibrary.Open(Me)
+            If Not opened Then
+                ' The defaults are now in the file. The lists are emptied before Open reads it back.
+                _Suppliers.Clear()
+                _Items.Clear()
+                _DefaultCategorySuppliers.Clear()
+                ObjectLibrary.Open(Me)
+            End If
         End Sub
 
         ''' <summary>
