@@ -38,13 +38,13 @@ Namespace Pricing
                 'Nothing to do
             Else
                 ' Project items whose ModelGUID matches no surveyed Model are dropped. The match
-                ' uses the exact Guid.ToString text with no case folding.
+                ' compares the Guid.ToString text without regard to letter case.
                 _ProjLib.Items.RemoveItems(Function(item) As Boolean
                                                Dim remove As Boolean = True
                                                For Each i In MaterialSurveyor
                                                    Dim m As Model = TryCast(i.KeyReference, Model)
                                                    If m IsNot Nothing Then
-                                                       If m.guid.ToString = item.ModelGUID Then
+                                                       If String.Equals(m.guid.ToString, item.ModelGUID, StringComparison.OrdinalIgnoreCase) Then
                                                            remove = False
                                                            Exit For
                                                        End If
@@ -136,8 +136,8 @@ Namespace Pricing
                 For Each tds In target.DefaultCategorySuppliers
                     If tds.Category = ds.Category Then
                         'sync the suppliers of the default category 
-                        SyncronizeSuppliers(mode, alsoUpdateData, ds.Supplier)
-                        changes.Add(New VelmeMex.Undo.UndoableChange(ds, "Supplier", ds.Supplier, tds.Supplier))
+                        changes.AddRange(SyncronizeSuppliers(mode, alsoUpdateData, ds.Supplier))
+                        changes.Add(New VelmeMex.Undo.UndoableChange(tds, "Supplier", target.GetSupplier(ds.Supplier.guid.ToString), tds.Supplier))
                         ' Resolved by guid so the target's default points at the target's own
                         ' supplier instance, never at the source one.
                         tds.Supplier = target.GetSupplier(ds.Supplier.guid.ToString)
