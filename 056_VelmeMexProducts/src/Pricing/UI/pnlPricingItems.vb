@@ -148,8 +148,10 @@ Public Class pnlPricingItems
     Private AggregatedPricingItems As New BindingList(Of EstimationPriceItem)
     Private LastEstimateItems As New ExtendedList(Of QuantityEstimation.Item)
     Public Sub UpdateDatasource(ByVal EstimateItems As ExtendedList(Of QuantityEstimation.Item))
-        LastEstimateItems.Clear()
-        LastEstimateItems.AddRange(EstimateItems)
+        If EstimateItems IsNot LastEstimateItems Then
+            LastEstimateItems.Clear()
+            LastEstimateItems.AddRange(EstimateItems)
+        End If
         AggregatedPricingItems.Clear()
         For Each Item In EstimateItems
             ' Items whose KeyReference is not a Model have no pricing entry and never appear in
