@@ -336,10 +336,11 @@ Public Class pnlSuppliers
     End Sub
 
     Private Function EditSupplier(s As Supplier) As Command
-        Dim frm As New frmEditSupplier(s)
-        If frm.ShowDialog = DialogResult.OK Then
-            Return frm.UndoCommand
-        End If
+        Using frm As New frmEditSupplier(s)
+            If frm.ShowDialog = DialogResult.OK Then
+                Return frm.UndoCommand
+            End If
+        End Using
         Return Nothing
     End Function
 
@@ -371,7 +372,7 @@ Public Class pnlSuppliers
             If DBGrid2Aux.ActiveRow IsNot Nothing Then
                 Dim oDefaultSupplier As DefaultCategorySupplier = CType(GridDefalultSuppliers.ActiveRow.ListObject, DefaultCategorySupplier)
                 Dim supplier0 As Supplier = oDefaultSupplier.Supplier
-                Dim supplier1 As Supplier = CType(DBGrid2Aux.SelectedRow.ListObject, Supplier)
+                Dim supplier1 As Supplier = CType(DBGrid2Aux.ActiveRow.ListObject, Supplier)
 
                 ' undo
                 Dim cmd = New Command(New UndoableChange(oDefaultSupplier, NameOf(DefaultCategorySupplier.Supplier), supplier1, supplier0, Nothing, ""), "", Nothing, Nothing)
