@@ -179,9 +179,10 @@ Public Class ProductsLibrary
     ''' <param name="ToUnit">Unit code</param>
     ''' <remarks></remarks>
     Public Sub ConvertUnit(ByVal ToUnit As Integer) Implements ILibraryWithUnits.ConvertUnit
-        ' This changes the current Units object in place and does not touch _LastUpdateUnits.
+        ' This changes the current Units object in place and records the result in _LastUpdateUnits.
         Me.Units.SetUnit(ToUnit, False)
         Me.Units.UpdateObjectViewUnits(Me)
+        _LastUpdateUnits = New Units(Me.Units)
     End Sub
 
     ''' <summary>
