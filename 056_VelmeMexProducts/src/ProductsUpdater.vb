@@ -36,7 +36,10 @@ Public MustInherit Class ProductsUpdater
             ' update the product Tables
             Dim tablesNodes As XmlNodeList = doc.SelectNodes("./Tables/Tables_Item")
             If tablesNodes IsNot Nothing AndAlso tablesNodes.Count > 0 Then
-                UpdateModelTables(fileVersion, tablesNodes, errors)
+                If Not UpdateModelTables(fileVersion, tablesNodes, errors) Then
+                    ' leave the file unsaved so the upgrade can run again
+                    Return False
+                End If
             End If
 
             ' update the version node
@@ -45,8 +48,8 @@ Public MustInherit Class ProductsUpdater
             ' save the document in its same directory
             XMLUtil.SaveXMLDocumentWithDefaultSettings(xmlFile, doc)
         Catch ex As Exception
-            ' Only an exception makes the result False. Problems from UpdateModelTables appear
-            ' only in errors.
+            ' An exception, or a False result from UpdateModelTables, makes the result False.
+            ' Problems from UpdateModelTables are reported in errors.
             retVal = False
             If errors <> "" Then errors &= System.Environment.NewLine
             errors &= ex.Message
