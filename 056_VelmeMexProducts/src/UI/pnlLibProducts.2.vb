@@ -145,7 +145,7 @@ Partial Public Class pnlLibProducts
                 _currentTable = value.Table
                 UpdateControls()
             End If
-            ActiveModelMainPanel.ActiveModel = value
+            If Not ActiveModelMainPanel Is Nothing Then ActiveModelMainPanel.ActiveModel = value
         End Set
     End Property
 
