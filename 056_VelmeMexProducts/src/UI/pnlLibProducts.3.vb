@@ -514,7 +514,7 @@ Namespace UI
 
                 Dim nImageKey As String = If(pl.Type = LibraryType.Local, "Folder", "FolderLocked")
                 ' The "C:" prefix on the node key marks a category node.
-                Dim nnode As TreeNode = MyTree.SelectedNode.Nodes.Add("C:" + c.guid.ToString, c.Name, nImageKey, nImageKey)
+                Dim nnode As TreeNode = n.Nodes.Add("C:" + c.guid.ToString, c.Name, nImageKey, nImageKey)
                 nnode.Tag = c
                 MyTree.SelectedNode = nnode
 
