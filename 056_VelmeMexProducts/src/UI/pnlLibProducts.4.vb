@@ -148,6 +148,7 @@ Namespace UI
 			Dim l As LibraryType = Me.GetNodeLibType(MyTree.SelectedNode)
 			If l <> LibraryType.UserLib Then
 				MsgBox(Me.L("Msg_SelectUsersLib"))
+				Exit Sub
 			End If
 			Dim SelectedLibrary As ProductsLibrary = GetNodeLibrary(MyTree.SelectedNode, LibraryType.NONE)
 			If SelectedLibrary Is Nothing Then Exit Sub
