@@ -98,7 +98,7 @@ Public Class pnlProductModels
             Dim ugr As UltraGridRow
             Do While it.MoveNext
                 ugr = it.Current
-                result.Add(CType(ugr.ListObject, Model))
+                If ugr.IsDataRow Then result.Add(CType(ugr.ListObject, Model))
             Loop
             ' The active row's model is included even when its row is not selected; the Contains
             ' check stops it being added twice.
