@@ -11,6 +11,12 @@ Public Class Util
         Dim ModelTable As Products.ModelTable = Model.Table
 
         changes.AddRange(CheckForTableAndAdd(project, ModelTable))
+        For Each t As Products.ModelTable In project.GetProductTables(Manager.Instance.GetModelTableCategory(ModelTable))
+            If t.guid.Equals(ModelTable.guid) Then
+                ModelTable = t
+                Exit For
+            End If
+        Next
 
         ' Now that the table is available (either existing or new, check
         ' if the ModelTable already contains the same model (guid) and if not
