@@ -125,7 +125,7 @@ Public MustInherit Class Manager
             {Categories.InterceptorTraps, "plumbing\interceptorTrap.png"},
             {Categories.LiftMachines, "Common\table.png"},
             {Categories.Luminaires, "Common\light-bulb.png"},
-            {Categories.NonReturnValves, "sifoni_16.png"},
+            {Categories.NonReturnValves, "Plumbing\sifoni_16.png"},
             {Categories.OilPumpMotors, "Common\table.png"},
             {Categories.OilPumps, "Common\table.png"},
             {Categories.PipeAccessories, "Common\ballvalve16.png"},
@@ -389,8 +389,8 @@ Public MustInherit Class Manager
                 End If
                 ' Contains uses Manufacturer's equality, so each manufacturer is posted and its
                 ' logo uploaded at most once per call.
-                If Not TransferedModels.Contains(Table.Manufacturer) Then
-                    If Table.Manufacturer.Website.StartsWith("www") Then Table.Manufacturer.Website = "http://" & Table.Manufacturer.Website
+                If Table.Manufacturer IsNot Nothing AndAlso Not TransferedModels.Contains(Table.Manufacturer) Then
+                    If Table.Manufacturer.Website IsNot Nothing AndAlso Table.Manufacturer.Website.StartsWith("www") Then Table.Manufacturer.Website = "http://" & Table.Manufacturer.Website
                     Comunicate(GetData(Table.Manufacturer, ProductsFamily.Category, Table.CreationDate, Table.MadeBy), WebClient.Services.SetManufacturersData)
                     If Table.Manufacturer.Image <> "" Then
                         Dim TempFile As String = VelmeMex.Applications.Application.Current.Folders.GetTempFilepath(IO.Path.GetExtension(Table.Manufacturer.Image), IO.Path.GetFileNameWithoutExtension(Table.Manufacturer.Image), True)
