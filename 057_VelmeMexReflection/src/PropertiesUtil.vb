@@ -80,10 +80,12 @@ Public Class PropertiesUtil
             Dim owner As Object = obj
             obj = p.GetValue(obj, Nothing)
             If obj Is Nothing Then
-                ' AllowNothingReturn is checked only for the last part of the path.
-                If i = pathParts.Length - 1 AndAlso Not AllowNothingReturn Then
+                ' A Nothing value at any part of the path is returned when AllowNothingReturn is
+                ' True; otherwise an exception is thrown.
+                If Not AllowNothingReturn Then
                     Throw New Exception(String.Format("Object: {0} for property: {1} in  path: {2} is nothing", owner.GetType().Name, pathParts(i), path))
                 End If
+                Return Nothing
             End If
         Next
         Return obj
@@ -114,9 +116,10 @@ Public Class PropertiesUtil
                 obj = p.GetValue(obj, Nothing)
             End If
             If obj Is Nothing Then
-                If i = pathParts.Length - 1 AndAlso Not AllowNothingReturn Then
+                If Not AllowNothingReturn Then
                     Throw New Exception(String.Format("Object: {0} for property: {1} in  path: {2} is nothing", owner.GetType().Name, pathParts(i), path))
                 End If
+                Return Nothing
             End If
         Next
         Return obj
@@ -161,6 +164,8 @@ Public Class PropertiesUtil
                 Dim nf As New NumberFormatProvider("", NumberFormatProvider.ReplaceOptions.None)
                 formatedValue = nf.Format(sch.Format, value)
             End If
+        Else
+            formatedValue = value.ToString
         End If
         Return formatedValue
     End Function
