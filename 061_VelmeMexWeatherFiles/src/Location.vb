@@ -64,7 +64,7 @@ Partial Public Class Location
 	Private _MonthlyRadiation As New TList(Of Radiation)
 
 	Private _SummerCN As New TDouble(1.0, "", "N1", , , , "SUMMER_CN")
-	Private _SummerWindVelocity As New TDouble(0.0, "N1", , , , , "SUMMER_WIND_VELOCITY")
+	Private _SummerWindVelocity As New TDouble(0.0, "", "N1", , , , "SUMMER_WIND_VELOCITY")
 
 	Private _WinterCN As New TDouble(1.0, "", "N1", , , , "WINTER_CN")
 	Private _WinterWindVelocity As New TDouble(0.0, "", "N1", , , , "WINTER_WIND_VELOCITY")
@@ -540,7 +540,7 @@ Partial Public Class Location
                    ' TimeZone 2 solar hour 1 lands in slot 2. Slots not written keep 0. Each
                    ' value written is the minimum over all orientations at that solar hour,
                    ' converted to nUnitP.
-                   vs(hourly.SolarTime - 1 + CInt(TimeZone)) = GetSHGFMinOfMonthAndSolarTime(month, hourly.SolarTime, nUnitP)
+                   vs((hourly.SolarTime - 1 + CInt(TimeZone) + 24) Mod 24) = GetSHGFMinOfMonthAndSolarTime(month, hourly.SolarTime, nUnitP)
                Next
 
                Return vs
@@ -560,7 +560,7 @@ Partial Public Class Location
                    ' Same slot shift as the minimum version: with TimeZone 2, solar hour 1 goes
                    ' to slot 2. Values arrive already in nUnitP, and slots with no hourly value
                    ' keep 0.
-                   values(hourly.SolarTime - 1 + CInt(TimeZone)) = hourly(orien)
+                   values((hourly.SolarTime - 1 + CInt(TimeZone) + 24) Mod 24) = hourly(orien)
                Next
 
                Return values
@@ -1109,7 +1109,7 @@ Partial Public Class Location
                    Case 90
                        Select Case System.Math.Round(o_angle, 0)
                            Case 0
-                               Return r.I_NE_90
+                               Return r.I_N_90
                            Case 45
                                Return r.I_NE_90
                            Case 90
