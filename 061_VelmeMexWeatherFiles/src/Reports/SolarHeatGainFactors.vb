@@ -140,7 +140,7 @@ Public Class SolarHeatGainFactors : Inherits Documents.Section
             ' This and the solar time heading each span two rows, so R03 supplies only the 17
             ' orientation headings. vbCrLf puts the unit on a second line.
             .AddCell(_strings.LocalizedString("DirectRadiation") & vbCrLf & _unitPowerPerArea, , , , , , 2)
-            .AddCell(String.Format("Συντελεστές ηλιακού θερμικού κέρδους, {0}", _unitPowerPerArea), , , , , 17)
+            .AddCell(String.Format("{0}, {1}", Applications.SimpleLocalization.L("Solar heat gain factors", "Συντελεστές ηλιακού θερμικού κέρδους"), _unitPowerPerArea), , , , , 17)
 
             'R03
             Const i As Orientations = -1
