@@ -315,6 +315,8 @@ Namespace UI
                 document1.Sections.Add(New WeatherFiles.Reports.SolarAirTemperatures(document1, ActiveLocation, New Integer() {CType(WeatherFileTree.SelectedNode.Tag, TeAir).Month}, _Units, ""))
             ElseIf TypeOf WeatherFileTree.SelectedNode.Tag Is ToAir Then
                 document1.Sections.Add(New WeatherFiles.Reports.OutsideAirConditions(document1, ActiveLocation, New Integer() {CType(WeatherFileTree.SelectedNode.Tag, ToAir).Month}, _Units, ""))
+            Else
+                Return
             End If
 
 
