@@ -223,11 +223,11 @@ Public Class WeatherCalculations
             Case 9
                 Return 258
             Case 10
-                Return 289
+                Return 288
             Case 11
-                Return 320
+                Return 318
             Case 12
-                Return 351
+                Return 348
             Case Else
                 Return 17
         End Select
@@ -279,7 +279,7 @@ Public Class WeatherCalculations
         v_Day = ((360 * (nDay - 1.0)) / 365)
         v_Day = Geometry.Angle.DToR(v_Day, False)
 
-        EOT = 0.0172 + 0.3278 * Cos(v_Day) - 7.3456 * Sin(v_Day) - 3.3468 * Cos(v_Day) * Cos(v_Day) - 9.3544 * Sin(2 * v_Day)
+        EOT = 0.0172 + 0.3278 * Cos(v_Day) - 7.3456 * Sin(v_Day) - 3.3468 * Cos(2 * v_Day) - 9.3544 * Sin(2 * v_Day)
 
         ' 720 solar minutes, equal longitudes and EOT 0 give 12:00.
         LAT = (SolarHour * 60 + SolarMinute + 4.0 * (L_st - L_loc) - EOT)
@@ -386,7 +386,7 @@ Public Class WeatherCalculations
         v_Day = Geometry.Angle.DToR(v_Day, False)
 
         'Sad Equation Of Time
-        EquationOfTime = 0.0172 + 0.3278 * Cos(v_Day) - 7.3456 * Sin(v_Day) - 3.3468 * Cos(v_Day) * Cos(v_Day) - 9.3544 * Sin(2 * v_Day)
+        EquationOfTime = 0.0172 + 0.3278 * Cos(v_Day) - 7.3456 * Sin(v_Day) - 3.3468 * Cos(2 * v_Day) - 9.3544 * Sin(2 * v_Day)
 
     End Function
 
