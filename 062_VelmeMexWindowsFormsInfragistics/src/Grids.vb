@@ -425,7 +425,7 @@ Public Class Grids
         ' Summaries go on band 0 only and are keyed "SUM_" plus the column key. Columns that are
         ' missing, or already have that summary, are skipped.
         Dim sumName As String = "SUM_" & strColumn
-        If Not .Summaries.Exists(sumName) AndAlso
+        If Not .Summaries.Exists(If(sumType <> Win.UltraWinGrid.SummaryType.Custom, sumName, "Custom" & sumName)) AndAlso
                              .Columns.Exists(strColumn) Then
           Dim sum As SummarySettings = Nothing
           If sumType <> Win.UltraWinGrid.SummaryType.Custom Then
@@ -806,8 +806,8 @@ Public Class Grids
     While rre.MoveNext
       r = rre.Current
       rr.Add(r)
-      ' Below the first level, the walk continues only through group-by rows.
-      If r.IsGroupByRow Then
+      ' Below the first level, the walk continues through every row that has child bands.
+      If r.ChildBands IsNot Nothing Then
         For Each cb As Win.UltraWinGrid.UltraGridChildBand In r.ChildBands
           rr.AddRange(Grids.GetChildBandRows(cb))
         Next
