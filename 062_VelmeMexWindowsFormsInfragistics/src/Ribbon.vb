@@ -82,10 +82,11 @@ Public Class Ribbon
                 'Do fancy drawing here
 
                 'Simple Case Just get a color from your datasource for a fancy page title color
-                Dim test As New SolidBrush(applicationMenuHeaderBackColor)
+                Using test As New SolidBrush(applicationMenuHeaderBackColor)
 
-                'Using you new color and the GI method FillRectangle to draw you own color in the section of the title page
-                drawParams.Graphics.FillRectangle(test, appMenuHeaderElement.Rect)
+                    'Using you new color and the GI method FillRectangle to draw you own color in the section of the title page
+                    drawParams.Graphics.FillRectangle(test, appMenuHeaderElement.Rect)
+                End Using
             End If
 
             Return True ' We want child elements not to be drawn
