@@ -15,5 +15,6 @@ Public Class frmShowDataTable
         Dim myFrm As frmShowDataTable
         myFrm = New frmShowDataTable(dt)
         myFrm.ShowDialog()
+        myFrm.Dispose()
     End Sub
 End Class
