@@ -161,11 +161,11 @@ Public Class RibbonGroup
                 ' This overrides whatever enabled state the Button constructor set.
                 t.Enabled = Enabled
             Case Else
-                ' Any non-Button type gives Nothing. That Nothing is still added to Tools
-                ' below and is also returned.
+                ' Any non-Button type gives Nothing. That Nothing is returned but is not
+                ' added to Tools.
                 t = Nothing
         End Select
-        _Tools.Add(t)
+        If t IsNot Nothing Then _Tools.Add(t)
         Return t
     End Function
 
