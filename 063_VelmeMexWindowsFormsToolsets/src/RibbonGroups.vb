@@ -205,7 +205,7 @@ Public Class RibbonGroups
         Dim copyCaption As String = ""
         Dim cutCaption As String = ""
         Dim pasteCaption As String = ""
-        Dim toolSize As Tool.ToolSize = Tool.ToolSize.Default_
+        Dim toolSize As Tool.ToolSize = Tool.ToolSize.ImageOnly
         Dim buttonGroupName As String = ""
 
         ' When True, Paste, Cut and Copy are all created with the same name "Clipboard". Otherwise
@@ -214,13 +214,13 @@ Public Class RibbonGroups
             buttonGroupName = "Clipboard"
         End If
 
-        ' With captions on, Cut and Copy switch from Default_ to ImageOnly size. Paste's size is
+        ' With captions on, Cut and Copy switch from ImageOnly to Default_ size. Paste's size is
         ' set separately from largePaste below and does not depend on this flag.
         If withCaptions Then
             copyCaption = localizedStrings.LocalizedString("toolCopy")
             cutCaption = localizedStrings.LocalizedString("toolCut")
             pasteCaption = localizedStrings.LocalizedString("toolPaste")
-            toolSize = Tool.ToolSize.ImageOnly
+            toolSize = Tool.ToolSize.Default_
         End If
 
         ' A large Paste button always gets its caption, even when withCaptions is False. Cut and
