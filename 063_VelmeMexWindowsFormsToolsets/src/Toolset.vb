@@ -187,8 +187,8 @@ Public Class Toolset
                 End Select
 
                 ' Equals uses the boxed type, so Integer 2 against Double 2.0 is not equal and is
-                ' reported as a change. A Nothing on either side reports nothing.
-                If objValue IsNot Nothing AndAlso toolValue IsNot Nothing AndAlso Not objValue.Equals(toolValue) Then
+                ' reported as a change. A Nothing tool value reports nothing.
+                If toolValue IsNot Nothing AndAlso (objValue Is Nothing OrElse Not objValue.Equals(toolValue)) Then
                     tr = New Triple(Of String, Object, Object)(t.BindingProperty, toolValue, objValue)
                 End If
             End If
@@ -467,7 +467,7 @@ Public Class Toolset
                     ' state. The comparison is case-sensitive.
                     If option1 = toolKey Then Continue For
                     Dim tool2 As Tool = GetTool(option1)
-                    If tool2 IsNot Nothing AndAlso TypeOf tool2 Is OptionButton Then
+                    If tool2 IsNot Nothing AndAlso TypeOf tool2 Is OptionButton AndAlso tool.Checked Then
 
                         ' The others take the inverse of the changed tool, so checking one
                         ' unchecks the rest of OptionGroupTools.
@@ -586,6 +586,7 @@ Public Class Toolset
         tv.Dock = DockStyle.Fill
         ' Modal: this blocks until the window is closed.
         form.ShowDialog()
+        form.Dispose()
     End Sub
 
     Private Function AddTool(n As TreeNode, t As Tool) As TreeNode
