@@ -111,43 +111,46 @@ Public Class ToolsetWrapper
 
     Public Sub Update(ByVal ToolElement As Object, ByVal DeleteExisting As Boolean)
         _ToolbarsManager.BeginUpdate()
+        Try
 
-        ' Dispatch uses the exact runtime type, so a subclass of one of these types is not found
-        ' here. Tool subclasses fall through to UpdateTool, and any other type is ignored.
-        Dim d As New Dictionary(Of Type, Action) From {
-            {GetType(UpdateComboArgs), Sub()
-                                           Dim args As UpdateComboArgs = DirectCast(ToolElement, UpdateComboArgs)
-                                           Dim infragisticsCombo As ComboBoxTool = GetComboBox(args)
-                                           If infragisticsCombo Is Nothing Then Exit Sub
-                                           UpdateComboTool(infragisticsCombo, args.Items, args.SelectedItem)
-                                       End Sub},
-            {GetType(UpdateTabCaptionArgs), Sub()
-                                                Dim args As UpdateTabCaptionArgs = DirectCast(ToolElement, UpdateTabCaptionArgs)
-                                                _ToolbarsManager.Ribbon.Tabs(args.TabKey).Caption = args.TabCaption
-                                            End Sub},
-            {GetType(Toolset), Sub() UpdateToolset(CType(ToolElement, Toolset), DeleteExisting)},
-            {GetType(Menu), Sub() UpdateMenu(CType(ToolElement, Menu))},
-            {GetType(TitleBar), Sub() UpdateTitleBar(CType(ToolElement, TitleBar), DeleteExisting)},
-            {GetType(Ribbon), Sub() UpdateRibbon(CType(ToolElement, Ribbon), DeleteExisting)},
-            {GetType(RibbonTab), Sub()
-                                     Dim Tab As RibbonTab = CType(ToolElement, RibbonTab)
-                                     UpdateRibbonTab(CType(ToolElement, RibbonTab), DeleteExisting)
-                                     Dim s = DebugContents
-                                     Dim s3 = DebugAllTools
-                                     Dim s2 = Tab.Contents
-                                 End Sub},
-            {GetType(RibbonGroup), Sub() UpdateRibbonGroup(CType(ToolElement, RibbonGroup), DeleteExisting)}
-        }
+            ' Dispatch uses the exact runtime type, so a subclass of one of these types is not found
+            ' here. Tool subclasses fall through to UpdateTool, and any other type is ignored.
+            Dim d As New Dictionary(Of Type, Action) From {
+                {GetType(UpdateComboArgs), Sub()
+                                               Dim args As UpdateComboArgs = DirectCast(ToolElement, UpdateComboArgs)
+                                               Dim infragisticsCombo As ComboBoxTool = GetComboBox(args)
+                                               If infragisticsCombo Is Nothing Then Exit Sub
+                                               UpdateComboTool(infragisticsCombo, args.Items, args.SelectedItem)
+                                           End Sub},
+                {GetType(UpdateTabCaptionArgs), Sub()
+                                                    Dim args As UpdateTabCaptionArgs = DirectCast(ToolElement, UpdateTabCaptionArgs)
+                                                    _ToolbarsManager.Ribbon.Tabs(args.TabKey).Caption = args.TabCaption
+                                                End Sub},
+                {GetType(Toolset), Sub() UpdateToolset(CType(ToolElement, Toolset), DeleteExisting)},
+                {GetType(Menu), Sub() UpdateMenu(CType(ToolElement, Menu))},
+                {GetType(TitleBar), Sub() UpdateTitleBar(CType(ToolElement, TitleBar), DeleteExisting)},
+                {GetType(Ribbon), Sub() UpdateRibbon(CType(ToolElement, Ribbon), DeleteExisting)},
+                {GetType(RibbonTab), Sub()
+                                         Dim Tab As RibbonTab = CType(ToolElement, RibbonTab)
+                                         UpdateRibbonTab(CType(ToolElement, RibbonTab), DeleteExisting)
+                                         Dim s = DebugContents
+                                         Dim s3 = DebugAllTools
+                                         Dim s2 = Tab.Contents
+                                     End Sub},
+                {GetType(RibbonGroup), Sub() UpdateRibbonGroup(CType(ToolElement, RibbonGroup), DeleteExisting)}
+            }
 
-        ' ToolElement must not be Nothing.
-        If d.ContainsKey(ToolElement.GetType) Then
-            d(ToolElement.GetType).Invoke
-        Else
-            ' Try this
-            If TypeOf ToolElement Is Tool Then UpdateTool(CType(ToolElement, Tool))
-        End If
+            ' ToolElement must not be Nothing.
+            If d.ContainsKey(ToolElement.GetType) Then
+                d(ToolElement.GetType).Invoke
+            Else
+                ' Try this
+                If TypeOf ToolElement Is Tool Then UpdateTool(CType(ToolElement, Tool))
+            End If
 
-        _ToolbarsManager.EndUpdate()
+        Finally
+            _ToolbarsManager.EndUpdate()
+        End Try
     End Sub
 
     Private Function GetComboBox(ByVal args As UpdateComboArgs) As ComboBoxTool
@@ -490,8 +493,8 @@ Public Class ToolsetWrapper
         Get
             Dim ret As String = ""
             For Each tb As Infragistics.Win.UltraWinToolbars.RibbonTab In _ToolbarsManager.Ribbon.Tabs
-                ' Every tab must have a non-Nothing Tag, or ToString throws.
-                ret = ret & $"Tab {tb.Key} Tag = {tb.Tag.ToString}     Visible=" & tb.Visible & Environment.NewLine
+                ' A Nothing Tag is shown as empty text.
+                ret = ret & $"Tab {tb.Key} Tag = {tb.Tag?.ToString}     Visible=" & tb.Visible & Environment.NewLine
                 For Each g As Infragistics.Win.UltraWinToolbars.RibbonGroup In tb.Groups
                     ret = ret & "   Group " & g.Key & "    Visible=" & g.Visible & Environment.NewLine
                     For Each t As ToolBase In g.Tools
@@ -557,104 +560,107 @@ Public Class ToolsetWrapper
         ' handlers return without raising ToolClick or ToolStateChanged, so updates made in code
         ' are not reported back as user input.
         _ChangeByCode = True
-        If TypeOf tool Is Button Then
-            Dim b As Button = CType(tool, Button)
-            Dim rb As ButtonTool = CType(RibbonTool, ButtonTool)
-            ' Comparing with Nothing tests against Color.Empty. An empty color leaves the current
-            ' color unchanged rather than resetting it.
-            If b.BackColor <> Nothing Then
-                rb.SharedProps.AppearancesLarge.Appearance.BackColor = b.BackColor
-                rb.SharedProps.AppearancesSmall.Appearance.BackColor = b.BackColor
-            End If
-            If b.ForeColor <> Nothing Then
-                rb.SharedProps.AppearancesLarge.Appearance.ForeColor = b.ForeColor
-                rb.SharedProps.AppearancesSmall.Appearance.ForeColor = b.ForeColor
-            End If
-        End If
-        If TypeOf tool Is PopupMenu Then
-            Dim t = CType(tool, PopupMenu)
-            Dim rpopup As Infragistics.Win.UltraWinToolbars.PopupMenuTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.PopupMenuTool)
-            ' The popup's children are rebuilt in toolset order. Existing child tools are
-            ' refreshed, new ones are created, and all are placed again.
-            rpopup.Tools.Clear()
-            rpopup.DropDownArrowStyle = t.Style
-            rpopup.Checked = t.Checked
-            For Each i As Tool In CType(tool, PopupMenu).Tools
-                If _ToolbarsManager.Tools.Exists(i.Key) Then
-                    UpdateTool(i)
-                Else
-                    AddTool(i)
+        Try
+            If TypeOf tool Is Button Then
+                Dim b As Button = CType(tool, Button)
+                Dim rb As ButtonTool = CType(RibbonTool, ButtonTool)
+                ' Comparing with Nothing tests against Color.Empty. An empty color leaves the current
+                ' color unchanged rather than resetting it.
+                If b.BackColor <> Nothing Then
+                    rb.SharedProps.AppearancesLarge.Appearance.BackColor = b.BackColor
+                    rb.SharedProps.AppearancesSmall.Appearance.BackColor = b.BackColor
                 End If
-                rpopup.Tools.AddTool(i.Key).InstanceProps.PreferredSizeOnRibbon = i.Size
-            Next
-        End If
-        If TypeOf tool Is OptionButton Then
-            ' OptionButton and StateButton both map to StateButtonTool. The ribbon tool must have
-            ' been created from the same tool type, or the cast throws.
-            Dim t As Infragistics.Win.UltraWinToolbars.StateButtonTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.StateButtonTool)
-            t.Checked = CType(tool, OptionButton).Checked
-        End If
-        If TypeOf tool Is StateButton Then
-            Dim t As Infragistics.Win.UltraWinToolbars.StateButtonTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.StateButtonTool)
-            t.Checked = CType(tool, StateButton).Checked
-        End If
-        If TypeOf tool Is PopupColorPicker Then
-            Dim t As Infragistics.Win.UltraWinToolbars.PopupColorPickerTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.PopupColorPickerTool)
-            t.SelectedColor = CType(tool, PopupColorPicker).SelectedColor
-        End If
-        If TypeOf tool Is PopupGallery Then
-            Dim t As Infragistics.Win.UltraWinToolbars.PopupGalleryTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.PopupGalleryTool)
-            Dim g As PopupGallery = CType(tool, PopupGallery)
-            t.Items.Clear()
-            For Each galleryItem As PopupGallery.GalleryItem In g.Items
-                Dim g_ As GalleryToolItem = New GalleryToolItem(galleryItem.Key)
-                g_.Settings.Appearance.Image = galleryItem.Image
-                g_.Title = galleryItem.Title
-                g_.Description = galleryItem.Description
-                g_.ToolTipTitle = galleryItem.TooltipTitle
-                g_.ToolTipText = galleryItem.TootltipText
-                g_.Tag = galleryItem.Tag
-                t.Items.Add(g_)
-                ' Selection compares by reference, so only an item whose Tag is the same object as
-                ' the gallery's Value becomes selected.
-                If galleryItem.Tag Is g.Value Then t.SelectedItem = g_
-            Next
-        End If
-        If TypeOf tool Is Combobox Then
-            Dim t As Infragistics.Win.UltraWinToolbars.ComboBoxTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.ComboBoxTool)
-            Dim cb As Combobox = CType(tool, Combobox)
-            t.ValueList.ValueListItems.Clear()
-            With t.ValueList.ValueListItems
-                For Each item As ComboboxItem In cb.Items
-                    Dim vi As New Infragistics.Win.ValueListItem(item.Value, item.Caption)
-                    vi.Appearance.Image = item.Image
-                    If item.BackColor <> Nothing Then vi.Appearance.BackColor = item.BackColor
-                    If item.ForeColor <> Nothing Then vi.Appearance.ForeColor = item.ForeColor
-                    .Add(vi)
+                If b.ForeColor <> Nothing Then
+                    rb.SharedProps.AppearancesLarge.Appearance.ForeColor = b.ForeColor
+                    rb.SharedProps.AppearancesSmall.Appearance.ForeColor = b.ForeColor
+                End If
+            End If
+            If TypeOf tool Is PopupMenu Then
+                Dim t = CType(tool, PopupMenu)
+                Dim rpopup As Infragistics.Win.UltraWinToolbars.PopupMenuTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.PopupMenuTool)
+                ' The popup's children are rebuilt in toolset order. Existing child tools are
+                ' refreshed, new ones are created, and all are placed again.
+                rpopup.Tools.Clear()
+                rpopup.DropDownArrowStyle = t.Style
+                rpopup.Checked = t.Checked
+                For Each i As Tool In CType(tool, PopupMenu).Tools
+                    If _ToolbarsManager.Tools.Exists(i.Key) Then
+                        UpdateTool(i)
+                    Else
+                        AddTool(i)
+                    End If
+                    rpopup.Tools.AddTool(i.Key).InstanceProps.PreferredSizeOnRibbon = i.Size
                 Next
-            End With
-            t.Value = cb.Value
-            t.IsActiveTool = False
-        End If
-        If TypeOf tool Is NumericUpDown Then
-            Dim n As NumericUpDown = CType(tool, NumericUpDown)
-            Dim t As Infragistics.Win.UltraWinToolbars.ControlContainerTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.ControlContainerTool)
-            CType(t.Control, NumericTool).Max = CType(tool, NumericUpDown).Max
-            CType(t.Control, NumericTool).Min = CType(tool, NumericUpDown).Min
-            ' Any ValueChanged raised by this assignment is ignored by
-            ' NumericToolValueChangedHandler because _ChangeByCode is True.
-            CType(t.Control, NumericTool).Value = n.Value
-            CType(t.Control, NumericTool).Enabled = tool.Enabled
-        End If
-        If TypeOf tool Is TextBox Then
-            Dim tb As TextBox = CType(tool, TextBox)
-            Dim t As Infragistics.Win.UltraWinToolbars.ControlContainerTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.ControlContainerTool)
-            CType(t.Control, TextTool).TextValue = tb.Text
-            CType(t.Control, TextTool).Enabled = tool.Enabled
-            If tb.ButtonGroup <> "" Then t.SharedProps.Caption = ""
-        End If
-        ' Reset here so later user edits are reported again. Only this method sets the flag.
-        _ChangeByCode = False
+            End If
+            If TypeOf tool Is OptionButton Then
+                ' OptionButton and StateButton both map to StateButtonTool. The ribbon tool must have
+                ' been created from the same tool type, or the cast throws.
+                Dim t As Infragistics.Win.UltraWinToolbars.StateButtonTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.StateButtonTool)
+                t.Checked = CType(tool, OptionButton).Checked
+            End If
+            If TypeOf tool Is StateButton Then
+                Dim t As Infragistics.Win.UltraWinToolbars.StateButtonTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.StateButtonTool)
+                t.Checked = CType(tool, StateButton).Checked
+            End If
+            If TypeOf tool Is PopupColorPicker Then
+                Dim t As Infragistics.Win.UltraWinToolbars.PopupColorPickerTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.PopupColorPickerTool)
+                t.SelectedColor = CType(tool, PopupColorPicker).SelectedColor
+            End If
+            If TypeOf tool Is PopupGallery Then
+                Dim t As Infragistics.Win.UltraWinToolbars.PopupGalleryTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.PopupGalleryTool)
+                Dim g As PopupGallery = CType(tool, PopupGallery)
+                t.Items.Clear()
+                For Each galleryItem As PopupGallery.GalleryItem In g.Items
+                    Dim g_ As GalleryToolItem = New GalleryToolItem(galleryItem.Key)
+                    g_.Settings.Appearance.Image = galleryItem.Image
+                    g_.Title = galleryItem.Title
+                    g_.Description = galleryItem.Description
+                    g_.ToolTipTitle = galleryItem.TooltipTitle
+                    g_.ToolTipText = galleryItem.TootltipText
+                    g_.Tag = galleryItem.Tag
+                    t.Items.Add(g_)
+                    ' Selection compares by reference, so only an item whose Tag is the same object as
+                    ' the gallery's Value becomes selected.
+                    If galleryItem.Tag Is g.Value Then t.SelectedItem = g_
+                Next
+            End If
+            If TypeOf tool Is Combobox Then
+                Dim t As Infragistics.Win.UltraWinToolbars.ComboBoxTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.ComboBoxTool)
+                Dim cb As Combobox = CType(tool, Combobox)
+                t.ValueList.ValueListItems.Clear()
+                With t.ValueList.ValueListItems
+                    For Each item As ComboboxItem In cb.Items
+                        Dim vi As New Infragistics.Win.ValueListItem(item.Value, item.Caption)
+                        vi.Appearance.Image = item.Image
+                        If item.BackColor <> Nothing Then vi.Appearance.BackColor = item.BackColor
+                        If item.ForeColor <> Nothing Then vi.Appearance.ForeColor = item.ForeColor
+                        .Add(vi)
+                    Next
+                End With
+                t.Value = cb.Value
+                t.IsActiveTool = False
+            End If
+            If TypeOf tool Is NumericUpDown Then
+                Dim n As NumericUpDown = CType(tool, NumericUpDown)
+                Dim t As Infragistics.Win.UltraWinToolbars.ControlContainerTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.ControlContainerTool)
+                CType(t.Control, NumericTool).Max = CType(tool, NumericUpDown).Max
+                CType(t.Control, NumericTool).Min = CType(tool, NumericUpDown).Min
+                ' Any ValueChanged raised by this assignment is ignored by
+                ' NumericToolValueChangedHandler because _ChangeByCode is True.
+                CType(t.Control, NumericTool).Value = n.Value
+                CType(t.Control, NumericTool).Enabled = tool.Enabled
+            End If
+            If TypeOf tool Is TextBox Then
+                Dim tb As TextBox = CType(tool, TextBox)
+                Dim t As Infragistics.Win.UltraWinToolbars.ControlContainerTool = CType(RibbonTool, Infragistics.Win.UltraWinToolbars.ControlContainerTool)
+                CType(t.Control, TextTool).TextValue = tb.Text
+                CType(t.Control, TextTool).Enabled = tool.Enabled
+                If tb.ButtonGroup <> "" Then t.SharedProps.Caption = ""
+            End If
+        Finally
+            ' Reset here so later user edits are reported again. Only this method sets the flag.
+            _ChangeByCode = False
+        End Try
     End Sub
 
     Private Sub UpdateComboTool(ByVal infraCombo As ComboBoxTool, ByVal items As IEnumerable(Of System.Tuple(Of String, Object)), ByVal selecteditem As Object)
