@@ -30,8 +30,11 @@ Public Class NumericWithButton
             ' programmatic sets never raise ValueChanged.
             If value = NumericUpDown.Value Or _PreventValueChangedEvent Then Exit Property
             _PreventValueChangedEvent = True
-            NumericUpDown.Value = value
-            _PreventValueChangedEvent = False
+            Try
+                NumericUpDown.Value = value
+            Finally
+                _PreventValueChangedEvent = False
+            End Try
         End Set
     End Property
 
