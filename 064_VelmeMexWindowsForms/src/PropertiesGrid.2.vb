@@ -440,7 +440,11 @@ Partial Public Class PropertiesGrid
                     lChange.OldValue = PropertiesUtil.GetPropertyValue(propData.Path, obj, True)
                     lChange.PropData = propData
                     lChange.NewValue = newValue
-                    If AutoCommitChanges Then propInfo.SetValue(lObject, newValue, Nothing)
+                    If AutoCommitChanges Then
+                        Dim lTarget As Object = New Object
+                        Dim lTargetPropInfo As PropertyInfo = PropertiesUtil.GetPropertyInfoFromPath(obj, propData.Path, lTarget)
+                        lTargetPropInfo.SetValue(lTarget, newValue, Nothing)
+                    End If
                     Me.UpdateDefaultStyle(node, newValue, propData)
 
                     lChangeList.Add(lChange)
@@ -520,9 +524,10 @@ Partial Public Class PropertiesGrid
 
     Private Function TrimPrefixFromPath(FullPath As String, PrefixPath As String) As String
 
-        ' Replace removes every occurrence of the prefix, not just a leading one. With prefix "A",
-        ' "A.B.A.C" becomes "B.C".
-        Return FullPath.Replace(PrefixPath & ".", "")
+        ' Only a leading occurrence of the prefix is removed. With prefix "A",
+        ' "A.B.A.C" becomes "B.A.C".
+        If FullPath.StartsWith(PrefixPath & ".") Then Return FullPath.Substring(PrefixPath.Length + 1)
+        Return FullPath
 
     End Function
 
@@ -611,7 +616,8 @@ Partial Public Class PropertiesGrid
 
             Dim lPictureBox As New PictureBox
             ' The cell text is used directly as the image key for the preview.
-            lPictureBox.Image = VelmeMex.Imaging.Utils.GetImage(ultraTree1.ActiveNode.Cells("Value").Value.ToString())
+            Dim lImagePath As String = Convert.ToString(ultraTree1.ActiveNode.Cells("Value").Value)
+            If lImagePath <> "" Then lPictureBox.Image = VelmeMex.Imaging.Utils.GetImage(lImagePath)
             lPictureBox.SizeMode = PictureBoxSizeMode.Zoom
 
             pnlDescriptionControl.Controls.Add(lPictureBox)
