@@ -138,7 +138,17 @@ Partial Public Class PropertiesGrid
 		' The enter handler runs first so defaults are filled and the original value is recorded
 		' before exit validation.
 		Me.ultraTree1_BeforeCellEnterEditMode(Me, New BeforeCellEnterEditModeEventArgs(node, col))
+		Dim cellValueBefore As Object = node.Cells("Value").Value
+		_lCellValueChangedByCode = True
+		node.Cells("Value").Value = newValue
+		_lCellValueChangedByCode = False
 		Me.ultraTree1_BeforeCellExitEditMode(Me, fakeEvent)
+		If fakeEvent.Cancel Then
+			_lCellValueChangedByCode = True
+			node.Cells("Value").Value = cellValueBefore
+			_lCellValueChangedByCode = False
+			Exit Sub
+		End If
 		Me.ProcessValueChange(node, newValue, oldvalue)
 	End Sub
 
