@@ -732,14 +732,14 @@ Partial Public Class PropertiesGrid
 			Dim _CellY = DirectCast(y, UltraTreeNodeCell)
 			Dim _TextX As String = Nothing
 			Dim _TextY As String = Nothing
-			If _CellX IsNot Nothing Then _TextX = _CellX.Value.ToString
-			If _CellY IsNot Nothing Then _TextY = _CellY.Value.ToString
+			If _CellX IsNot Nothing AndAlso _CellX.Value IsNot Nothing Then _TextX = _CellX.Value.ToString
+			If _CellY IsNot Nothing AndAlso _CellY.Value IsNot Nothing Then _TextY = _CellY.Value.ToString
 			If _TextX Is Nothing And _TextY Is Nothing Then
 				Return 0
 			ElseIf _TextX Is Nothing Then
 				Return -1
 			ElseIf _TextY Is Nothing Then
-				Return -1
+				Return 1
 			Else
 				Dim _NodeX As UltraTreeNode = _CellX.Node
 				Dim _NodeY As UltraTreeNode = _CellY.Node
