@@ -59,7 +59,7 @@ Partial Public Class PropertiesGrid
                     TextBox.Tag = NewNode
                     TextBox.Multiline = True
                     TextBox.Dock = DockStyle.Fill
-                    TextBox.Text = PropertyValue.ToString()
+                    TextBox.Text = Convert.ToString(PropertyValue)
                     ' The multiline box replaces the description text for this node and is
                     ' placed in the description panel. The cell itself shows the value as a
                     ' link.
@@ -70,7 +70,7 @@ Partial Public Class PropertiesGrid
                     ContainerEditor.Tag = NewNode
                     Dim UrlLink As New LinkLabel
                     AddHandler UrlLink.Click, AddressOf UrlClicked
-                    UrlLink.Text = PropertyValue.ToString()
+                    UrlLink.Text = Convert.ToString(PropertyValue)
                     ContainerEditor.EditingControl = UrlLink
                     NewNode.Cells("Value").Editor = ContainerEditor
                     NewNode.Cells("Value").Value = PropertyValue
@@ -102,7 +102,9 @@ Partial Public Class PropertiesGrid
                     .Add(TextBox)
 
                     ' Keeps the drop-down editor informed when the cell value changes.
-                    AddHandler NewNode.EditorResolved.ValueChanged, AddressOf UpdateMultilineDropDown
+                    ' The handler finds the node through the editor's Tag.
+                    TextEditor.Editor.Tag = NewNode
+                    AddHandler NewNode.Cells("Value").EditorResolved.ValueChanged, AddressOf UpdateMultilineDropDown
                 Case EditorTypes.NumericUpDown
                     Dim TextEditor As New UltraTextEditor
                     TextEditor.Nullable = True
@@ -405,7 +407,7 @@ Partial Public Class PropertiesGrid
         Dim value As Decimal
         ' If the editor text does not parse, stepping starts from the value the property
         ' shows.
-        If Not Decimal.TryParse(treeNode1.Cells("Value").EditorResolved.Value.ToString(), value) Then
+        If Not Decimal.TryParse(Convert.ToString(treeNode1.Cells("Value").EditorResolved.Value), value) Then
             value = CType(ValueToShow(propData), Decimal)
         End If
         ' Rounds through the display format before stepping. With Format "0.00", a value of
