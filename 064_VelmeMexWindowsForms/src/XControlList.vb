@@ -315,7 +315,7 @@ Public Class XControlList
         Dim ll As List(Of XLabel) =
                 _Controls.OfType(Of XLabel).
                           Where(Function(l) Not String.IsNullOrWhiteSpace(l.Validation)).
-                          Where(Function(l) l.ObjectName = ObjectName).ToList
+                          Where(Function(l) String.Equals(l.ObjectName, ObjectName, StringComparison.OrdinalIgnoreCase)).ToList
         For Each l In ll
             Dim _l As XLabel = l
             Dim vr2 = ob.Validate()
