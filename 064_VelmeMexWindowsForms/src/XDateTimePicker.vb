@@ -73,21 +73,25 @@ Public Class XDateTimePicker
         ' This flag stops ValueChanged from treating the programmatic assignment as a user edit
         ' and recording an undo step.
         _SelfUpdate = True
-        _DatePick.Value = CDate(CType(_DataObjects.Item(_DataObjects.Count - 1), DataRow).Item(_PropertyName))
+        Dim rowValue As Object = CType(_DataObjects.Item(_DataObjects.Count - 1), DataRow).Item(_PropertyName)
+        If Not IsDBNull(rowValue) Then _DatePick.Value = CDate(rowValue)
         _SelfUpdate = False
       End If
     Else
       _SelfUpdate = True
-      Dim _value As Object = PropertiesUtil.GetPropertyValue(_DataObjects(_DataObjects.Count - 1), _PropertyName, -1, "")
-      If _value IsNot Nothing Then
-        _DatePick.Value = CDate(_value)
+      Try
+        Dim _value As Object = PropertiesUtil.GetPropertyValue(_DataObjects(_DataObjects.Count - 1), _PropertyName, -1, "")
+        If _value IsNot Nothing Then
+          _DatePick.Value = CDate(_value)
 
-      Else
-        MsgBox("Control: '" & _DatePick.Name & "'" & Environment.NewLine &
-               "Property: '" & _PropertyName & "' not found for: '" & _ObjectName & "'", MsgBoxStyle.Critical)
-      End If
+        Else
+          MsgBox("Control: '" & _DatePick.Name & "'" & Environment.NewLine &
+                 "Property: '" & _PropertyName & "' not found for: '" & _ObjectName & "'", MsgBoxStyle.Critical)
+        End If
 
-      _SelfUpdate = False
+      Finally
+        _SelfUpdate = False
+      End Try
     End If
   End Sub
 
