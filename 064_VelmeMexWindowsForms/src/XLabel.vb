@@ -116,7 +116,7 @@ Public Class XLabel
       ' formatting step.
       SetExtendedProperties()
 
-      If _Formatting <> "" Then
+      If _Formatting <> "" AndAlso Not IsDBNull(_value) Then
         ' The value is parsed as Single before formatting. For example, 12.345 with "0.0" gives
         ' "12.3". Text that is not numeric throws.
         _Label.Text = CSng(_value.ToString).ToString(_Formatting)
