@@ -119,12 +119,15 @@ Public Class XNumericUpDown
         ' here, datasource is set automaticly using setdatasource after setting the property
         ' like name or property name in the Designer
         If TypeOf _DataObjects(0) Is DataRow Then
-            ' Deleted and detached rows are skipped, and the control keeps its current value.
+            ' Deleted and detached rows and null values are skipped, and the control keeps its current value.
             If DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Deleted AndAlso
        DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Detached Then
                 _SelfUpdate = True
-                _NumericUpDown.Value = CDec(DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow)(_PropertyName))
-                _SelfUpdate = False
+                Try
+                    If Not DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).IsNull(_PropertyName) Then _NumericUpDown.Value = Constrain(CDec(DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow)(_PropertyName)), _NumericUpDown)
+                Finally
+                    _SelfUpdate = False
+                End Try
             End If
         Else
             _SelfUpdate = True
@@ -236,7 +239,7 @@ Public Class XNumericUpDown
             If schema IsNot Nothing Then
                 Dim deci As Integer = 2
                 ' A format such as "n3" gives 3 decimal places.
-                Integer.TryParse(schema.Format.ToLowerInvariant.Replace("n", ""), deci)
+                If Not Integer.TryParse(schema.Format.ToLowerInvariant.Replace("n", ""), deci) Then deci = 2
                 _NumericUpDown.DecimalPlaces = deci
                 ' An edit format, where the schema has one, gives the decimals while editing.
                 If Not String.IsNullOrEmpty(schema.EditFormat) AndAlso Integer.TryParse(schema.EditFormat.ToLowerInvariant.Replace("n", ""), deci) Then _NumericUpDown.DecimalPlaces = deci
