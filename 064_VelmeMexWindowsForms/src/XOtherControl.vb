@@ -36,7 +36,8 @@ Public Class XOtherControl
             _Translations(Language.ToLowerInvariant).ContainsKey(_Control.Name) Then
             _Control.Text = _Translations(Language.ToLowerInvariant)(_Control.Name)
         ElseIf _resourceManager IsNot Nothing Then
-            _Control.Text = _resourceManager.GetString(_Control.Name)
+            Dim s As String = _resourceManager.GetString(_Control.Name)
+            If s IsNot Nothing Then _Control.Text = s
         End If
 
     End Sub
