@@ -73,7 +73,7 @@ Public Class XPicture
                 If propInfo.PropertyType Is GetType(Image) Then
                     _Picture.Image = DirectCast(value, Image)
                 ElseIf propInfo.PropertyType Is GetType(String) Then
-                    _Picture.Image = Utils.GetImage(value.ToString)
+                    _Picture.Image = If(value Is Nothing, Nothing, Utils.GetImage(value.ToString))
                 End If
             Else
                 ' A property that cannot be found is reported by naming the control, property
