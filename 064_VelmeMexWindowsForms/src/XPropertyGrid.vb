@@ -265,7 +265,8 @@ Public Class XPropertyGrid
     Private Sub UpdateSinglePropData(propertySchemaInfo As VelmeMex.DataTypes.SchemaInfo, propData As PropertiesGrid.PropData, baseObject As Object, Resources As Dictionary(Of String, String))
 
         Dim ConstantValue As Object = Nothing
-        Dim propertyInfo = PropertiesUtil.GetPropertyInfoFromPath(baseObject, propData.Path, ConstantValue)
+        Dim propertyPath As String = If(propData.IsObjectListItemProperty, propData.Path, propData.FullPath)
+        Dim propertyInfo = PropertiesUtil.GetPropertyInfoFromPath(baseObject, propertyPath, ConstantValue)
 
         SetLocalizedStrings(propData, Resources)
 
@@ -286,7 +287,7 @@ Public Class XPropertyGrid
             End If
 
             propData.DefaultValue = propertySchemaInfo.DefaultValue
-            propData.Unit = Units.UnitConverter.GetUnitDescription(PropertiesUtil.GetPropertyUnit(baseObject, propData.Path), False)
+            propData.Unit = Units.UnitConverter.GetUnitDescription(PropertiesUtil.GetPropertyUnit(baseObject, propertyPath), False)
             propData.Format = propertySchemaInfo.Format
             propData.Symbol = propertySchemaInfo.Symbol
             propData.NumericMinValue = propertySchemaInfo.Min
@@ -315,7 +316,7 @@ Public Class XPropertyGrid
                 Dim categoryAttribute = CType(Attribute.GetCustomAttribute(propertyInfo, GetType(PropertyCategoryAttribute)), PropertyCategoryAttribute)
                 propData.Category = $"Cat_{categoryAttribute.Key}"
                 If Not String.IsNullOrWhiteSpace(categoryAttribute.Label) Then
-                    Resources(categoryAttribute.Key) = categoryAttribute.Label
+                    Resources(propData.Category) = categoryAttribute.Label
                 End If
 
                 Dim categoryValues As VelmeMex.Localization.Attributes.PropertyCategory() = CType([Enum].GetValues(GetType(VelmeMex.Localization.Attributes.PropertyCategory)), VelmeMex.Localization.Attributes.PropertyCategory())
@@ -479,7 +480,7 @@ Public Class XPropertyGrid
         If vrg Is Nothing OrElse vrg.Status <> ValidationResultStatus.Fail Then
             Return String.Empty
         Else
-            Return $"{TSystem.SimpleLocalization.L("ERRORS", "ΛΑΘΗ", _Language)}: {vrg.MessageFail})"
+            Return $"{TSystem.SimpleLocalization.L("ERRORS", "ΛΑΘΗ", _Language)}: {vrg.MessageFail}"
         End If
     End Function
 
@@ -492,7 +493,7 @@ Public Class XPropertyGrid
             Dim result As New List(Of Object)
 
             If TypeOf Me.Source Is IList Then
-                result.AddRange(CType(Me.Source, IEnumerable(Of Object)))
+                result.AddRange(CType(Me.Source, IList).Cast(Of Object)())
             Else
                 result.Add(Me.Source)
             End If
