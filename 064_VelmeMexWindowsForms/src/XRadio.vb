@@ -111,9 +111,9 @@ Public Class XRadio
         If _DataObjects Is Nothing OrElse _DataObjects.Count = 0 Then Exit Sub
         Dim v As Integer = -1
         ' Whether the items are rows is decided by the first item, but the shown value comes from
-        ' the last one. A deleted or detached row leaves v at -1.
+        ' the last one. A deleted or detached row, or a null value, leaves v at -1.
         If TypeOf _DataObjects(0) Is DataRow Then
-            If DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Deleted AndAlso DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Detached Then
+            If DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Deleted AndAlso DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Detached AndAlso Not DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).IsNull(_PropertyName) Then
                 v = CInt(DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).Item(_PropertyName))
             End If
         Else
