@@ -58,9 +58,10 @@ Public Class XTextBox
         Dim tb As TextBox = DirectCast(sender, TextBox)
         ' This also stops the box's own Ctrl+Z from changing text outside the command history.
         tb.ClearUndo() 'Note: *Before* attaching your own undo tracking code, Undo() *MUST* be cleared.
+        If _DataObjects Is Nothing Then Exit Sub
         Dim u As New List(Of UndoableChange)
         For Each o As Object In _DataObjects
-            If o.GetType Is GetType(DataRow) Then
+            If TypeOf o Is DataRow Then
                 ' Rows are written directly on every keystroke and are not part of the command, so
                 ' they cannot be undone through it.
                 DirectCast(o, DataRow).Item(_PropertyName) = _TextBox.Text
@@ -100,8 +101,11 @@ Public Class XTextBox
             _SelfUpdate = True
             Dim o = _DataObjects(_DataObjects.Count - 1)
             Dim av As Object = PropertiesUtil.GetPropertyValue(o, _PropertyName, -1, "")
+            Dim parent As Object = Nothing
             If av IsNot Nothing Then
                 _TextBox.Text = av.ToString
+            ElseIf PropertiesUtil.GetPropertyInfoFromPath(o, _PropertyName, parent) IsNot Nothing Then
+                _TextBox.Text = ""
             Else
                 MsgBox("Control: '" + _TextBox.Name + "'" + Environment.NewLine + "Property: '" + _PropertyName + "' not found for: '" + _ObjectName + "'", MsgBoxStyle.Critical)
             End If
