@@ -30,7 +30,10 @@ Public Class XToolStripMenuItem
             ' Falls back to a resource string named after the item. Without a resource
             ' manager, the caption stays unchanged.
             If _resourceManager IsNot Nothing Then
-                _ToolstripMenuItem.Text = _resourceManager.GetString(_ToolstripMenuItem.Name)
+                Dim resourceText As String = _resourceManager.GetString(_ToolstripMenuItem.Name)
+                If resourceText IsNot Nothing Then
+                    _ToolstripMenuItem.Text = resourceText
+                End If
             End If
         End If
     End Sub
