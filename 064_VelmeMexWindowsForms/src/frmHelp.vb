@@ -4,6 +4,7 @@
 ''' </summary>
 Public Class frmHelp
     Private Shared instance As frmHelp
+    Private Shared lastFile As String
     Private Sub New()
         InitializeComponent()
     End Sub
@@ -14,8 +15,12 @@ Public Class frmHelp
 
         ' The .html extension lets the browser render the written body as HTML rather than plain
         ' text.
-        Dim filename As String = System.IO.Path.GetTempFileName.Replace(".tmp", ".html")
+        Dim tempName As String = System.IO.Path.GetTempFileName
+        Dim filename As String = tempName.Replace(".tmp", ".html")
+        System.IO.File.Delete(tempName)
+        DeleteLastFile()
         System.IO.File.WriteAllText(filename, help.HtmlBody)
+        lastFile = filename
         Try
             instance.Text = help.Title
             instance.WebBrowser1.Navigate(New Uri(filename))
@@ -28,6 +33,15 @@ Public Class frmHelp
         End Try
         Return instance
     End Function
+
+    Private Shared Sub DeleteLastFile()
+        If lastFile IsNot Nothing AndAlso System.IO.File.Exists(lastFile) Then System.IO.File.Delete(lastFile)
+        lastFile = Nothing
+    End Sub
+
+    Private Sub frmHelp_ClosedCleanup(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        DeleteLastFile()
+    End Sub
 
     Private Sub gridHelp_InitializeLayout(ByVal sender As Object, ByVal e As Global.Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs)
         e.Layout.Bands(0).Columns("Icon").Hidden = True
