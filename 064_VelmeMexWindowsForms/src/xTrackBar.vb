@@ -147,9 +147,12 @@ Public Class XTrackBar
                 If DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Deleted AndAlso _
                     DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Detached Then
                     _SelfUpdate = True
-                    ' A DBNull field fails the conversion to Decimal.
-                    _TrackBar.Value = ConvertToNormalized(DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow)(_PropertyName))
-                    _SelfUpdate = False
+                    Try
+                        ' A DBNull field fails the conversion to Decimal.
+                        _TrackBar.Value = ConvertToNormalized(DirectCast(_DataObjects(_DataObjects.Count - 1), DataRow)(_PropertyName))
+                    Finally
+                        _SelfUpdate = False
+                    End Try
                 End If
             Else
                 _SelfUpdate = True
@@ -222,13 +225,13 @@ Public Class XTrackBar
                                 Case "formatting"
                                     Select Case de.Value.ToString.ToLowerInvariant
                                         Case "n1", "n2", "n3", "n4", "n5", "n6", "n7", "n8", "n9", "n10"
+                                            _Formatting = de.Value.ToString
+                                            ' For example, "n3" gives 10 ^ 3 = 1000. Keys are handled
+                                            ' in enumeration order, so a minimum, maximum or increment
+                                            ' reached before "formatting" keeps the factor that was in
+                                            ' effect at that moment.
+                                            _NormalizationFactor = CInt(10 ^ (_Formatting.ToLowerInvariant.Replace("n", "")))
                                     End Select
-                                    _Formatting = de.Value.ToString
-                                    ' For example, "n3" gives 10 ^ 3 = 1000. Keys are handled
-                                    ' in enumeration order, so a minimum, maximum or increment
-                                    ' reached before "formatting" keeps the factor that was in
-                                    ' effect at that moment.
-                                    _NormalizationFactor = CInt(10 ^ (_Formatting.ToLowerInvariant.Replace("n", "")))
                                 Case "minvalue"
                                     _MinimumValue = de.Value
                                     _TrackBar.MinValue = ConvertToNormalized(de.Value)
@@ -273,10 +276,10 @@ Public Class XTrackBar
 
     Public Property ReadOnly_ As Boolean Implements XControls.IEdits.ReadOnly_
         Get
-            Return _TrackBar.Enabled
+            Return Not _TrackBar.Enabled
         End Get
         Set(value As Boolean)
-            _TrackBar.Enabled = ReadOnly_
+            _TrackBar.Enabled = Not value
         End Set
     End Property
 
