@@ -13,7 +13,7 @@ Public Class XUltraTabPage
         _resourceManager = resourceManager
     End Sub
 
-    Private _UltraTabPage As Global.Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Private WithEvents _UltraTabPage As Global.Infragistics.Win.UltraWinTabControl.UltraTabPageControl
     Private _Translations As Dictionary(Of String, Dictionary(Of String, String))
     Private _resourceManager As System.Resources.ResourceManager
 
@@ -44,7 +44,7 @@ Public Class XUltraTabPage
     ''' <summary>
     ''' RightClick is raised only here, and always with Nothing as event arguments.
     ''' </summary>
-    Private Sub _UltraTabPage_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub _UltraTabPage_MouseUp(sender As Object, e As MouseEventArgs) Handles _UltraTabPage.MouseUp
         If e.Button = MouseButtons.Right Then
             RaiseEvent RightClick(Me, Nothing)
         End If
