@@ -27,7 +27,7 @@ Partial Public Class PropertiesGrid
 
         Dim lCurrentValue As Decimal
 
-        If Decimal.TryParse(lNode.Cells("Value").EditorResolved.Value.ToString, lCurrentValue) = False Then
+        If Decimal.TryParse(Convert.ToString(lNode.Cells("Value").EditorResolved.Value), lCurrentValue) = False Then
             lCurrentValue = CDec(ValueToShow(lPropData))
         End If
 
