@@ -100,7 +100,7 @@ Partial Public Class PropertiesGrid
 					Case "browse"
 						Dim odialog As New OpenFileDialog
 						odialog.Filter = pdata.FilepathFilter
-						odialog.FileName = node.Cells("Value").Value.ToString
+						odialog.FileName = Convert.ToString(node.Cells("Value").Value)
 						' If the current path is not an existing file, the dialog starts in the
 						' configured directory instead.
 						If Not System.IO.File.Exists(odialog.FileName) Then
