@@ -188,5 +188,51 @@ Namespace XControls.Tests
         Assert.AreEqual("", tree.Nodes(0).Text)
     End Sub
 
+    ''' <summary>
+    ''' Two objects shown at once (two rooms selected): a value typed for them is kept in each.
+    ''' </summary>
+    <TestMethod()> Public Sub EditOfSeveralObjectsIsKeptInEach()
+        Dim first As New ObjWithProperty(Of String)("old"), second As New ObjWithProperty(Of String)("old")
+        Dim grid As New PropertiesGrid(Nothing, Nothing) With {.Dock = DockStyle.Fill}
+        grid.InitializeProperties({New PropertiesGrid.PropData("MyProperty", False, "My property", eControlType:=PropertiesGrid.EditorTypes.Text)})
+        grid.Source = New List(Of Object) From {first, second}
+        Using form As New Form
+            form.Controls.Add(grid)
+            form.Show()
+            Application.DoEvents()
+            Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+            Dim node = CType(tree, System.Windows.Forms.TreeView).Nodes.Cast(Of TreeNode).Single(Function(n) CType(n.Tag, UltraTreeNode).Key = "MyProperty")
+            GetType(System.Windows.Forms.TreeView).GetMethod("OnNodeMouseClick", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(tree, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, node.Bounds.Right - 2, node.Bounds.Top + 2)})
+            tree.Controls.OfType(Of TextBox).Single().Text = "new"
+            grid.EndActiveEdit(True)
+        End Using
+        Assert.AreEqual("new", first.MyProperty)
+        Assert.AreEqual("new", second.MyProperty)
+    End Sub
+
+    ''' <summary>
+    ''' A web address property with no address yet is shown.
+    ''' </summary>
+    <TestMethod()> Public Sub UrlWithoutValueIsShown()
+        Dim grid As New PropertiesGrid(Nothing, Nothing)
+        grid.InitializeProperties({New PropertiesGrid.PropData("MyProperty", False, "Web site", eControlType:=PropertiesGrid.EditorTypes.URL)})
+        grid.Source = New ObjWithProperty(Of String)(Nothing)
+        Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+        Assert.IsNotNull(tree.GetNodeByKey("MyProperty"))
+    End Sub
+
+    ''' <summary>
+    ''' Selecting a picture file property with no file yet shows an empty preview.
+    ''' </summary>
+    <TestMethod()> Public Sub EmptyPictureFileShowsAnEmptyPreview()
+        Dim prop As New PropertiesGrid.PropData("MyProperty", False, "Picture", eControlType:=PropertiesGrid.EditorTypes.Filepath) With {.DisplayImageAsDescription = True}
+        Dim grid As New PropertiesGrid(Nothing, Nothing)
+        grid.InitializeProperties({prop})
+        grid.Source = New ObjWithProperty(Of String)(Nothing)
+        Dim tree = CType(grid.Controls.Find("ultraTree1", True)(0), UltraTree)
+        tree.GetNodeByKey("MyProperty").Selected = True
+        Assert.IsNull(grid.Controls.Find("pnlDescriptionControl", True)(0).Controls.OfType(Of PictureBox).Single().Image)
+    End Sub
+
 End Class
 End Namespace
