@@ -95,8 +95,8 @@ namespace VelmeMex.Physics
             // Equation of time in minutes as a Fourier series in the day angle, e.g. about −0.64
             // min on day 1 where the day angle is 0.
             double E = 0.0172d + 0.3278d
-                * Math.Cos(rad) - 7.3456d * Math.Sin(rad) - 3.3468d * (Math.Cos(rad)
-                * Math.Cos(rad)) - 9.3544d * Math.Sin(2 * rad);
+                * Math.Cos(rad) - 7.3456d * Math.Sin(rad) - 3.3468d * Math.Cos(2 * rad)
+                - 9.3544d * Math.Sin(2 * rad);
 
             // Multiply by 60 to get value in minutes: 
             float H1 = (int)Math.Round((double)((SolarHour * 60 + SolarMinute + 4 * (L_st - L_loc) - E)));
