@@ -311,6 +311,21 @@ Imports VelmeMex.Piping.Elements
     End Sub
 
     ''' <summary>
+    ''' Climate data: Print preview with the weather file's top node selected, which holds no
+    ''' monthly results, makes no report and throws nothing.
+    ''' </summary>
+    <TestMethod()> Public Sub ClimateData_PrintPreviewOnTheWeatherFileNode_MakesNoReport()
+        Using pnl As New VelmeMex.WeatherFiles.UI.pnlLocation(prjh.Units)
+            pnl.ActiveLocation = prjh.Location
+            pnl.LoadWeatherFileTree()
+            Dim tree = CType(pnl.Controls.Find("SplitTreeAndUltraGrids", True)(0), SplitContainer).Panel1.Controls.OfType(Of VelmeMex.WindowsForms.SearchableTreeView).Single.Tree
+            tree.SelectedNode = tree.Nodes(0)
+            Assert.IsNull(tree.SelectedNode.Tag)
+            pnl.Action("printpreview")
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Climate data: Select location... makes a city of the weather files library (Berlin) the
     ''' project's location, with its design temperatures for the heat and cooling loads; undo gives
     ''' the template's location back.
