@@ -148,6 +148,7 @@ Public Class pnlRiser
             Case "CHECKNODES"
                 Dim f As New frmNodesModel(_Project, Nothing)
                 f.ShowDialog()
+                f.Dispose()
             Case "DIMENSIONSETTINGS"
             Case "REFRESH"
                 InitializePropertyGrid()
