@@ -1086,4 +1086,25 @@ Imports VectorDraw.Professional.vdObjects
         Abbreviations.prjh.PipeRoutes.ToList.ForEach(Sub(pr) pr.Calculate())
         Assert.AreEqual(radiator1.G, VelmeMex.Units.UnitConverter.ChangeWaterFlowRateToCircuitWaterFlowRate(trunk.G, Abbreviations.prjh.Units.Unit_WaterFlowRate, Abbreviations.prjh.Units.Unit_CircuitWaterFlowRate), 0.000001)
     End Sub
+    <TestMethod()>
+    Public Sub ProjectValidator_PipeWithoutRoute_KeepsAFittingThatAPipeOfARouteStillUses()
+        TestInitialize()
+        Dim manifold = Abbreviations.AddManifold(0, 0)
+        Dim radiator1 = Abbreviations.AddRadiator(6.73, -2)
+        Abbreviations.ClickDoublePipeTool()
+        Architectural.Tests.Abbreviations.Click(manifold.GetFirstUnconnectedSecondaryPortsPairedPoint)
+        Architectural.Tests.Abbreviations.Click(radiator1.GetUnconnectedDoublePipeConnectionPoint)
+        ' One pipe at a fitting of the route loses its route: the validator removes that pipe, and
+        ' the fitting stays for the route's other pipe.
+        Dim elements = Abbreviations.prjh.Building.Elements
+        Dim fitting = elements.OfType(Of PipeFitting).First(Function(f) f.ConnectedPipes.Count > 1)
+        Dim pipeWithoutRoute = fitting.ConnectedPipes.First
+        Dim pipeOfRoute = fitting.ConnectedPipes.Last
+        pipeWithoutRoute.PipeRoute = Nothing
+        Dim validator As New VelmeMex.Piping.Validation.ProjectValidator(Abbreviations.prjh)
+        validator.Validate()
+        Assert.IsFalse(elements.Contains(pipeWithoutRoute))
+        Assert.IsTrue(elements.Contains(pipeOfRoute))
+        Assert.IsTrue(elements.Contains(fitting))
+    End Sub
 End Class
