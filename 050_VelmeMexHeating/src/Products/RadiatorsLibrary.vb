@@ -309,7 +309,10 @@ Public Class RadiatorsLibrary
                 '==========================================================================================================
                 Dim tableNodes As System.Xml.XmlNodeList = doc.SelectNodes("./Tables/Tables_Item")
                 If tableNodes IsNot Nothing AndAlso tableNodes.Count > 0 Then
-                    UpdateModelTables(schemaVersion, tableNodes, errors)
+                    If Not UpdateModelTables(schemaVersion, tableNodes, errors) Then
+                        ' leave the file unsaved so the upgrade can run again
+                        Return False
+                    End If
                 End If
 
                 'Update schema version
