@@ -49,7 +49,7 @@ Public Class pnlHeatingModels
             Dim retVal As New List(Of Model)
             Dim Ctr As UltraGridRow
             For Each Ctr In GridModels.Selected.Rows
-                Call retVal.Add(CType(Ctr.ListObject, Model))
+                If Ctr.IsDataRow Then Call retVal.Add(CType(Ctr.ListObject, Model))
             Next
 
             If Not (ActiveModel Is Nothing) AndAlso Not retVal.Contains(ActiveModel) Then
