@@ -96,7 +96,7 @@ Public Class pnlRadiatorModels
             Dim enu As Infragistics.Win.UltraWinGrid.RowEnumerator = GridModels.Selected.Rows.GetEnumerator()
             While enu.MoveNext
                 Dim R As Infragistics.Win.UltraWinGrid.UltraGridRow = enu.Current
-                lista.Add(R.ListObject())
+                If R.IsDataRow Then lista.Add(R.ListObject())
             End While
             If Not ActiveModel Is Nothing Then
                 If Not lista.Contains(ActiveModel) Then lista.Add(ActiveModel)
