@@ -108,7 +108,7 @@ Public Class pnlElectricalModels
         Get
             Dim lm As New List(Of Model)
             For Each r In Me.GridModels.Selected.Rows
-                lm.Add(CType(r.ListObject, Model))
+                If r.IsDataRow Then lm.Add(CType(r.ListObject, Model))
             Next
             ' The active model is appended last, and only if it is not already selected. The list
             ' is therefore non-empty whenever a data row is active, even with no rows selected.
