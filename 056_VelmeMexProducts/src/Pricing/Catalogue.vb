@@ -192,9 +192,8 @@ Namespace Pricing
         End Function
         Public Function Exists(Product As Model) As Boolean
             For Each t In ippc.Items
-                ' Exact string comparison. It matches because ModelGUID was stored from
-                ' Guid.ToString.
-                If t.ModelGUID = Product.guid.ToString Then Return True
+                ' Compared without regard to letter case, as Item.IsSame does.
+                If String.Equals(t.ModelGUID, Product.guid.ToString, StringComparison.OrdinalIgnoreCase) Then Return True
             Next
             Return False
         End Function
@@ -214,9 +213,8 @@ Namespace Pricing
 
         Public Function GetItem(modelGuid As String) As Item
             For Each i In ippc.Items
-                ' Case-sensitive, unlike GetSupplierItems. Pass the guid in Guid.ToString form,
-                ' which is lowercase.
-                If i.ModelGUID = modelGuid Then
+                ' Compared without regard to letter case, as in GetSupplierItems.
+                If String.Equals(i.ModelGUID, modelGuid, StringComparison.OrdinalIgnoreCase) Then
                     Return i
                 End If
             Next
