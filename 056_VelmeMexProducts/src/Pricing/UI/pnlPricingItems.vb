@@ -263,7 +263,7 @@ Public Class pnlPricingItems
                 Dim pi As EstimationPriceItem = GridItems.ActiveRow.ListObject
                 Dim i As Item = pi.PricingItem
                 Dim si As SupplierItem = i.SelectedSupplierItem
-                Dim s As Supplier = DBGrid2Aux.SelectedRow.ListObject
+                Dim s As Supplier = DBGrid2Aux.ActiveRow.ListObject
                 Dim NewSupplierItem As SupplierItem = _ippc.GetSupplierItem(i.ModelGUID, s.guid.ToString)
                 If NewSupplierItem Is Nothing Then
                     ' No supplier item exists yet for this model and supplier, so one is created
