@@ -383,7 +383,9 @@ Public MustInherit Class Manager
                     ' The temp file is requested with the image's own base name and extension, so
                     ' the uploaded file carries that name (lowercased by TransferFile).
                     Dim TempFile As String = VelmeMex.Applications.Application.Current.Folders.GetTempFilepath(IO.Path.GetExtension(Table.Image), IO.Path.GetFileNameWithoutExtension(Table.Image), True)
-                    Table.ImageBitmap.Save(TempFile)
+                    Using Img = Table.ImageBitmap
+                        Img.Save(TempFile)
+                    End Using
                     TransferFile(TempFile, "/ProductsLibrary/ProductImages/")
                     TransferedTableImgs.Add(Table.Image)
                 End If
