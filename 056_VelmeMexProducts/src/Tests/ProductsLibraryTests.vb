@@ -181,5 +181,31 @@ Namespace Tests
             Assert.AreEqual(model.guid, projectTable.Models(1).guid)
             Assert.AreEqual(2, libTable.Models.Count)
         End Sub
+
+        ''' <summary>
+        ''' The shared pricing catalogue opens the catalogue file that holds a user's supplier, keeps
+        ''' that supplier and adds the generic one.
+        ''' </summary>
+        <TestMethod()>
+        Public Sub PricingCatalogueKeepsStoredSupplier()
+            Applications.Application.SetInstance(New TestApplication())
+            Applications.Application.Current.Initialize()
+            Manager.SetInstance(New TestProductsManager())
+            Dim file As String = Applications.Application.Current.Folders.UserLibrariesFolder("products_pricing_catalogue.lib")
+            Dim stored As New Pricing.Catalogue With {.Filename = file}
+            stored.Suppliers.Add(New Pricing.Supplier("Heating Supplies Ltd"))
+            stored.Save()
+
+            Dim lockedByApp As String = ""
+            Dim catalogue As Pricing.Catalogue = Pricing.Catalogue.TryGetSharedLib(lockedByApp)
+            Assert.IsNotNull(catalogue)
+            Dim names As New List(Of String)
+            For Each s In catalogue.Suppliers
+                names.Add(s.Name)
+            Next
+            CollectionAssert.Contains(names, "Heating Supplies Ltd")
+            Assert.IsNotNull(catalogue.GetGenericSupplier())
+            IO.File.Delete(file)
+        End Sub
     End Class
 End Namespace
