@@ -79,7 +79,8 @@ Public Class XLabel
     Else
       ' If no translation exists and there is no resource manager, the caption stays unchanged.
       If _resourceManager IsNot Nothing Then
-        _Label.Text = _resourceManager.GetString(_Label.Name)
+        Dim s As String = _resourceManager.GetString(_Label.Name)
+        If s IsNot Nothing Then _Label.Text = s
       End If
     End If
   End Sub
@@ -91,7 +92,7 @@ Public Class XLabel
 
     Dim _value As Object = Nothing
 
-    If _DataObjects(0).GetType Is GetType(DataRow) Then
+    If TypeOf _DataObjects(0) Is DataRow Then
       ' For a deleted or detached row nothing is shown, and the label keeps its previous text.
       If CType(_DataObjects(0), DataRow).RowState <> DataRowState.Deleted AndAlso CType(_DataObjects(0), DataRow).RowState <> DataRowState.Detached Then
         _value = CType(_DataObjects(0), DataRow).Item(_PropertyName)
@@ -102,8 +103,11 @@ Public Class XLabel
       Dim TypedValue As Object = PropertiesUtil.GetPropertyValue(_DataObjects(0), _PropertyName, unit, _Formatting)
       _Unit = UnitConverter.GetUnitDescription(unit, False)
 
+      Dim parent As Object = Nothing
       If TypedValue IsNot Nothing Then
         _value = TypedValue
+      ElseIf PropertiesUtil.GetPropertyInfoFromPath(_DataObjects(0), _PropertyName, parent) IsNot Nothing Then
+        _Label.Text = ""
       Else
         MsgBox("Control: '" & _Label.Name & "'" & Environment.NewLine &
                "Property: '" & _PropertyName & "' not found for: '" & _ObjectName & "'", MsgBoxStyle.Critical)
@@ -137,7 +141,7 @@ Public Class XLabel
     If _DataObjects Is Nothing OrElse _DataObjects.Count = 0 Then Exit Sub
 
     ' Get the extended properties for the control
-    If _DataObjects(0).GetType Is GetType(DataRow) Then
+    If TypeOf _DataObjects(0) Is DataRow Then
       Dim dt As DataTable = CType(_DataObjects(0), DataRow).Table
       If dt.Columns.Contains(_PropertyName) Then
         If dt.Columns(_PropertyName).ExtendedProperties.ContainsKey("Formatting") Then
