@@ -94,13 +94,13 @@ Public Class XRadio
                 Continue For
             End If
             ' A per-language entry, keyed by the lowercased language and the control name, wins
-            ' over the resources. GetString gives Nothing for an unknown name, which blanks the
-            ' caption.
+            ' over the resources. An unknown resource name keeps the caption.
             If _Translations.ContainsKey(Language.ToLowerInvariant) AndAlso _Translations(Language.ToLowerInvariant).ContainsKey(kvp.Value.Name) Then
                 kvp.Value.Text = _Translations(Language.ToLowerInvariant)(kvp.Value.Name)
             Else
                 If _resourceManager IsNot Nothing Then
-                    kvp.Value.Text = _resourceManager.GetString(kvp.Value.Name)
+                    Dim s As String = _resourceManager.GetString(kvp.Value.Name)
+                    If s IsNot Nothing Then kvp.Value.Text = s
                 End If
             End If
         Next
@@ -156,11 +156,12 @@ Public Class XRadio
         ' writes.
         If Not rButton.Checked Then Exit Sub
         Dim newValue As Integer = ValueFromRadio(rButton)
+        If _DataObjects Is Nothing Then Exit Sub
         Dim u As New List(Of UndoableChange)
         ' Rows are written directly and are not part of the command. Other objects go into one
         ' command, so one click is one undo step across all of them.
         For Each o As Object In _DataObjects
-            If o.GetType Is GetType(DataRow) Then
+            If TypeOf o Is DataRow Then
                 DirectCast(o, DataRow).Item(_PropertyName) = newValue
             Else
                 Dim parent As Object = Nothing
