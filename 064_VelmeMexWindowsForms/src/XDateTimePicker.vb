@@ -99,14 +99,13 @@ Public Class XDateTimePicker
   Private Sub DateChangedHandler(sender As Object, e As EventArgs)
 
     If _SelfUpdate Then Exit Sub
+    If _DataObjects Is Nothing Then Exit Sub
 
     Dim cmds As New List(Of UndoableChange)
 
     ' Every entry receives the new date, not only the displayed one.
     For Each obj In _DataObjects
-      ' This is an exact type match, so rows of a subclass of DataRow take the reflection path
-      ' instead.
-      If obj.GetType Is GetType(DataRow) Then
+      If TypeOf obj Is DataRow Then
         ' Rows are written directly, so this change is not added to the undo command.
         CType(obj, DataRow)(_PropertyName) = _DatePick.Value
       Else
