@@ -85,11 +85,11 @@ Public Class XNumericUpDown
     Private Sub ValueChangedHandler(sender As Object, e As EventArgs)
 
         If _SelfUpdate Then Return
+        If _DataObjects Is Nothing Then Return
         Dim undoChanges As New List(Of UndoableChange)
         For Each Obj In _DataObjects
-            ' This is an exact type test, so rows of a DataRow subclass take the property path
-            ' below. Rows are written directly and are not part of the undo command.
-            If Obj.GetType Is GetType(DataRow) Then
+            ' Rows are written directly and are not part of the undo command.
+            If TypeOf Obj Is DataRow Then
                 DirectCast(Obj, DataRow)(_PropertyName) = _NumericUpDown.Value
             Else
                 Dim propInfo As PropertyInfo
@@ -187,7 +187,7 @@ Public Class XNumericUpDown
     ''' </summary>
     Private Sub SetExtendedProperties()
         If _DataObjects Is Nothing OrElse _DataObjects.Count = 0 Then Return
-        If _DataObjects(0).GetType Is GetType(DataRow) Then
+        If TypeOf _DataObjects(0) Is DataRow Then
             ' A missing column leaves the control's settings untouched.
             If Not DirectCast(_DataObjects(0), DataRow).Table.Columns.Contains(_PropertyName) Then
                 _ExtendedPropertiesSet = True
