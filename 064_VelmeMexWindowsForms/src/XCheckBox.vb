@@ -82,7 +82,8 @@ Public Class XCheckBox
         If _Translations.ContainsKey(Language.ToLowerInvariant) AndAlso _Translations(Language.ToLowerInvariant).ContainsKey(_CheckBox.Name) Then
             _CheckBox.Text = _Translations(Language.ToLowerInvariant)(_CheckBox.Name)
         Else
-            If _resourceManager IsNot Nothing Then _CheckBox.Text = _resourceManager.GetString(_CheckBox.Name)
+            Dim s As String = If(_resourceManager Is Nothing, Nothing, _resourceManager.GetString(_CheckBox.Name))
+            If s IsNot Nothing Then _CheckBox.Text = s
         End If
     End Sub
 
@@ -94,10 +95,10 @@ Public Class XCheckBox
         ' The first element decides between the DataRow and reflection branches, but the value
         ' shown always comes from the last element.
         If TypeOf (_DataObjects(0)) Is DataRow Then
-            ' Deleted or detached rows are not read, and the checkbox keeps its previous state.
+            ' Deleted or detached rows and null values are not read, and the checkbox keeps its previous state.
             If CType(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Deleted AndAlso CType(_DataObjects(_DataObjects.Count - 1), DataRow).RowState <> DataRowState.Detached Then
                 _SelfUpdate = True
-                _CheckBox.Checked = CBool(CType(_DataObjects(_DataObjects.Count - 1), DataRow).Item(_PropertyName))
+                If Not CType(_DataObjects(_DataObjects.Count - 1), DataRow).IsNull(_PropertyName) Then _CheckBox.Checked = CBool(CType(_DataObjects(_DataObjects.Count - 1), DataRow).Item(_PropertyName))
                 _SelfUpdate = False
             End If
         Else
@@ -118,10 +119,11 @@ Public Class XCheckBox
         ' Without this guard, every Update would write the loaded value back and create undo
         ' commands.
         If _SelfUpdate Then Exit Sub
+        If _DataObjects Is Nothing Then Exit Sub
         Dim cmds As New List(Of UndoableChange)
         Dim id As Integer
         For Each o In _DataObjects
-            If o.GetType Is GetType(DataRow) Then
+            If TypeOf o Is DataRow Then
                 ' DataRow targets are written directly and add no UndoableChange. If every target
                 ' is a DataRow, ChangedData is not raised.
                 CType(o, DataRow).Item(_PropertyName) = _CheckBox.Checked
