@@ -236,9 +236,8 @@ Public Class XComboBox
         Dim changes As New List(Of Undo.UndoableChange)
 
         For Each o In _DataObjects
-            ' Only an exact DataRow type is written directly, and that write is not recorded as a
-            ' change. Subclassed rows take the reflection path.
-            If o.GetType() Is GetType(DataRow) Then
+            ' A DataRow is written directly, and that write is not recorded as a change.
+            If TypeOf o Is DataRow Then
                 DirectCast(o, DataRow)(_PropertyName) = val
 
             Else
@@ -274,7 +273,7 @@ Public Class XComboBox
         Dim changes As New List(Of Undo.UndoableChange)
 
         For Each o In _DataObjects
-            If o.GetType() Is GetType(DataRow) Then
+            If TypeOf o Is DataRow Then
                 DirectCast(o, DataRow)(_PropertyName) = val
 
             Else
