@@ -103,13 +103,11 @@ Public Class XTrackBar
     End Function
 
     Private Sub ValueChangedHandler(sender As System.Object, e As System.EventArgs)
-        If Not _SelfUpdate Then
+        If Not _SelfUpdate AndAlso _DataObjects IsNot Nothing Then
             Dim uct As New List(Of Undo.UndoableChange)
             For Each o In _DataObjects
-                ' Only the exact type DataRow takes this path. Such rows are written directly
-                ' and add nothing to the undo command. Subclasses of DataRow take the
-                ' reflection path.
-                If o.GetType Is GetType(DataRow) Then
+                ' Rows are written directly and add nothing to the undo command.
+                If TypeOf o Is DataRow Then
                     DirectCast(o, DataRow)(_PropertyName) = ConvertFromNormalized(_TrackBar.Value)
                 Else
                     Dim ParentObject As Object = Nothing
@@ -210,7 +208,7 @@ Public Class XTrackBar
     ''' </summary>
     Private Sub SetExtendedProperties()
         If _DataObjects IsNot Nothing AndAlso _DataObjects.Count <> 0 Then
-            If _DataObjects(0).GetType Is GetType(DataRow) Then
+            If TypeOf _DataObjects(0) Is DataRow Then
                 ' A missing column leaves the factor and range as they were.
                 If Not DirectCast(_DataObjects(0), DataRow).Table.Columns.Contains(_PropertyName) Then
                     _ExtendedPropertiesSet = True
