@@ -18,13 +18,13 @@ Public Class XToolStripButton
     End Sub
 
     Sub Localize(Language As String) Implements XControls.ILocalizable.Localize
-        ' A per-language entry wins over the resources. An unknown resource name gives Nothing and
-        ' blanks the caption.
+        ' A per-language entry wins over the resources. An unknown resource name keeps the caption.
         If _Translations.ContainsKey(Language.ToLowerInvariant) AndAlso _Translations(Language.ToLowerInvariant).ContainsKey(_ToolStripButton.Name) Then
             _ToolStripButton.Text = _Translations(Language.ToLowerInvariant)(_ToolStripButton.Name)
         Else
             If _resourceManager IsNot Nothing Then
-                _ToolStripButton.Text = _resourceManager.GetString(_ToolStripButton.Name)
+                Dim s As String = _resourceManager.GetString(_ToolStripButton.Name)
+                If s IsNot Nothing Then _ToolStripButton.Text = s
             End If
         End If
     End Sub
