@@ -28,7 +28,8 @@ Public Class XUltraTabPage
             ' Falls back to a resource string named after the page. Without a resource
             ' manager, the caption stays unchanged.
             If _resourceManager IsNot Nothing Then
-                _UltraTabPage.Tab.Text = _resourceManager.GetString(_UltraTabPage.Name)
+                Dim s As String = _resourceManager.GetString(_UltraTabPage.Name)
+                If s IsNot Nothing Then _UltraTabPage.Tab.Text = s
             End If
         End If
     End Sub
