@@ -30,5 +30,39 @@ Namespace XControls.Tests
         Assert.AreEqual(uNum.Maximum, uNum.Value)
     End Sub
 
+    ''' <summary>
+    ''' A bound row's value outside the limits shows clamped, and a later edit reaches the row.
+    ''' </summary>
+    <TestMethod()> Public Sub RowValueOutOfMinMax()
+        Dim num As New System.Windows.Forms.NumericUpDown With {.Minimum = 45, .Maximum = 55, .Tag = "object=MyObj property=MyProperty"}
+        Dim table As New System.Data.DataTable("MyObj")
+        table.Columns.Add("MyProperty", GetType(Decimal))
+        Dim row = table.Rows.Add(100D)
+
+        Dim xUpDown As New XNumericUpDown(num)
+        xUpDown.Datasource = row
+        Assert.AreEqual(55D, num.Value)
+
+        num.Value = 50
+        Assert.AreEqual(50D, row("MyProperty"))
+    End Sub
+
+    ''' <summary>
+    ''' A bound row holding no value leaves the field as it is, and a later edit reaches the row.
+    ''' </summary>
+    <TestMethod()> Public Sub RowNullValue()
+        Dim num As New System.Windows.Forms.NumericUpDown With {.Minimum = 45, .Maximum = 55, .Tag = "object=MyObj property=MyProperty"}
+        Dim table As New System.Data.DataTable("MyObj")
+        table.Columns.Add("MyProperty", GetType(Decimal))
+        Dim row = table.Rows.Add(DBNull.Value)
+
+        Dim xUpDown As New XNumericUpDown(num)
+        xUpDown.Datasource = row
+        Assert.AreEqual(45D, num.Value)
+
+        num.Value = 50
+        Assert.AreEqual(50D, row("MyProperty"))
+    End Sub
+
 End Class
 End Namespace
