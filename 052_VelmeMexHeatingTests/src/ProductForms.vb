@@ -340,6 +340,23 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub HydronicSettings_CopyTheSelectedPipingSystem()
+        ' General → Hydronic settings: the piping system selected in the tree is the one Copy psystem copies.
+        Dim project As New VelmeMex.Heating.HeatingProject("CopyPipingSystem", "")
+        Using pnl As New VelmeMex.Heating.UI.pnlHeatingGeneral(project)
+            AddHandler pnl.DataChanged, Sub(c As VelmeMex.Undo.Command, sender As Object) c.Execute()
+            Dim tree = pnl.Controls.Find("ProjectTree", True).OfType(Of TreeView).Single
+            Dim node = VelmeMex.WindowsForms.Treeview.GetAllNodes(tree).First(Function(n) TypeOf n.Tag Is VelmeMex.Piping.PipingSystem)
+            Dim system = CType(node.Tag, VelmeMex.Piping.PipingSystem)
+            Dim count = project.PipeSettings.PipingSystems.Count
+            tree.SelectedNode = node
+            pnl.Action("CopyPSystem")
+            Assert.AreEqual(count + 1, project.PipeSettings.PipingSystems.Count)
+            Assert.AreEqual(system.Name & " (Copy)", project.PipeSettings.PipingSystems.Last.Name)
+        End Using
+    End Sub
+
+    <TestMethod()>
     Public Sub ProjectBIMLibraries_ResetFamilyOfTheUserLibrary()
         ' A family added from the user's library resets to that library's copy: its model renamed in the project gets its name back.
         Dim project As New VelmeMex.Heating.HeatingProject("ResetUserFamily", "")

@@ -158,7 +158,13 @@ Partial Public Class pnlHeatingGeneral
 
     Private Sub ProjectTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles ProjectTree.AfterSelect
         If e.Node Is Nothing Then Return
-        ShowPanel(GetPanelFor(e.Node))
+        Dim panel = GetPanelFor(e.Node)
+        ' A piping system's node makes it the panel's system; a folder's node clears it.
+        If panel Is _pnlPipingSystems Then
+            _pnlPipingSystems.ActivePSystem = TryCast(e.Node.Tag, Piping.PipingSystem)
+            If panel Is _CurrentPanel Then RaiseEvent UpdateVisualisedToolset(Nothing, True)
+        End If
+        ShowPanel(panel)
     End Sub
 
     ''' <summary>
