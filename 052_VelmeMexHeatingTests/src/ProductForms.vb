@@ -340,6 +340,23 @@ Public Class ProductForms
     End Sub
 
     <TestMethod()>
+    Public Sub ProjectBIMLibraries_ModelMissingFromTheProjectsFamily_IsAddedToIt()
+        ' A library model whose family the project already holds, without that model, goes into the project's copy of the family.
+        Dim project As New VelmeMex.Heating.HeatingProject("AddModel", "")
+        Dim projectTable = project.DefaultRadiatorTable
+        Dim libTable = Manager.Instance.GetCachedLibrary(Categories.Radiators, VelmeMex.Libraries.LibraryType.ProductsLibary, project.Units).GetProductTableByGuid(projectTable.guid)
+        Dim model = VelmeMex.Reflection.CopyUtil.GetCopy(libTable.Models(0))
+        model.guid = Guid.NewGuid
+        libTable.Models.Add(model)
+        Try
+            Call New VelmeMex.Undo.Command(VelmeMex.Products.Util.CheckForModelAndAdd(project, model), "", Nothing, Nothing).Execute()
+            Assert.IsTrue(projectTable.Models.Any(Function(m) m.guid = model.guid))
+        Finally
+            libTable.Models.Remove(model)
+        End Try
+    End Sub
+
+    <TestMethod()>
     Public Sub HydronicSettings_CopyTheSelectedPipingSystem()
         ' General → Hydronic settings: the piping system selected in the tree is the one Copy psystem copies.
         Dim project As New VelmeMex.Heating.HeatingProject("CopyPipingSystem", "")

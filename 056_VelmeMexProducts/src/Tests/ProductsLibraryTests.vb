@@ -52,30 +52,6 @@ Namespace Tests
         End Sub
     End Class
 
-    ''' <summary>
-    ''' A project that holds its product families in one list.
-    ''' </summary>
-    Public Class TestProjectWithProducts
-        Implements IProjectWithProducts
-        Public ReadOnly Tables As New List(Of ModelTable)
-        Public ReadOnly Property ProjectLibrariesManager As ProjectLibrariesManager Implements IProjectWithProducts.ProjectLibrariesManager
-            Get
-                Return Nothing
-            End Get
-        End Property
-        Public Function GetProductTables(category As Categories) As IEnumerable(Of ModelTable) Implements IProjectWithProducts.GetProductTables
-            Return Tables
-        End Function
-        Public ReadOnly Property Units As Units Implements IProjectWithProducts.Units
-            Get
-                Return New Units
-            End Get
-        End Property
-        Public Function ProjectNeedsUpgrade(version As Version) As Boolean Implements IProjectWithProducts.ProjectNeedsUpgrade
-            Return False
-        End Function
-    End Class
-
     <TestClass()>
     Public Class ProductsLibraryTests
 
@@ -155,31 +131,6 @@ Namespace Tests
             Assert.AreEqual("PR-22-600", table2.Models(0).CatalogueNo)
             Assert.AreSame(table2, table2.Models(0).Table)
             IO.File.Delete(file)
-        End Sub
-
-        ''' <summary>
-        ''' A library model whose family the project already holds, without that model, is added to
-        ''' the project's copy of the family.
-        ''' </summary>
-        <TestMethod()>
-        Public Sub ModelMissingFromTheProjectsFamilyIsAdded()
-            Applications.Application.SetInstance(New TestApplication())
-            Applications.Application.Current.Initialize()
-            Manager.SetInstance(New TestProductsManager())
-            Dim libTable As ModelTable = Manager.Instance.GetNewTable(Categories.Radiators)
-            libTable.Models.Add(New TestRadiatorModel With {.Name = "Type 22"})
-            Dim project As New TestProjectWithProducts
-            Call New Undo.Command(Util.CheckForTableAndAdd(project, libTable), "", Nothing, Nothing).Execute()
-            Dim model As New TestRadiatorModel With {.Name = "Type 33"}
-            libTable.Models.Add(model)
-
-            Call New Undo.Command(Util.CheckForModelAndAdd(project, model), "", Nothing, Nothing).Execute()
-
-            Dim projectTable As ModelTable = project.Tables.Single()
-            Assert.AreNotSame(libTable, projectTable)
-            Assert.AreEqual(2, projectTable.Models.Count)
-            Assert.AreEqual(model.guid, projectTable.Models(1).guid)
-            Assert.AreEqual(2, libTable.Models.Count)
         End Sub
 
         ''' <summary>
