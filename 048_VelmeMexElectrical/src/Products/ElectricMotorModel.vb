@@ -6,7 +6,7 @@ Namespace Products
         Inherits Model
 
 #Region " Properties "
-        Private _KW As TDoubleU = New TDoubleU(0, 4301, "Pn", "N2", Decimal.MinValue, Decimal.MaxValue, 1,, , True,, CType(1, SchemaInfo.PropType))
+        Private _KW As TDoubleU = New TDoubleU(0, 4301, "Pn", "N2", Decimal.MinValue, Decimal.MaxValue, 1,, , True,, SchemaInfo.PropType.NumericUpDown)
         Public Property KW As Double
             Get
                 Return Me._KW.Value
@@ -25,11 +25,11 @@ Namespace Products
             End Get
         End Property
 
-        Private _FLA As TDoubleU = New TDoubleU(0, 4101, "FLA", "N1", Decimal.MinValue, Decimal.MaxValue, 1,, , True,, CType(1, SchemaInfo.PropType))
+        Private _FLA As TDoubleU = New TDoubleU(0, 4101, "FLA", "N1", Decimal.MinValue, Decimal.MaxValue, 1,, , True,, SchemaInfo.PropType.NumericUpDown)
         ''' <summary>
         ''' FLA and In are separate values built the same way. Setting one never updates the other.
         ''' </summary>
-        Private _In As TDoubleU = New TDoubleU(0, 4101, "In", "N1", Decimal.MinValue, Decimal.MaxValue, 1,, , True,, CType(1, SchemaInfo.PropType))
+        Private _In As TDoubleU = New TDoubleU(0, 4101, "In", "N1", Decimal.MinValue, Decimal.MaxValue, 1,, , True,, SchemaInfo.PropType.NumericUpDown)
         Public Property FLA As Double
             Get
                 Return Me._FLA.Value
@@ -47,7 +47,7 @@ Namespace Products
             End Set
         End Property
 
-        Private _CosF As TDoubleU = New TDoubleU(0, , "συνφ", "N2", 0.1, 1, 1,, , True,, CType(1, SchemaInfo.PropType))
+        Private _CosF As TDoubleU = New TDoubleU(0, , "συνφ", "N2", 0.1, 1, 1,, , True,, SchemaInfo.PropType.NumericUpDown)
         Public Property CosF As Double
             Get
                 Return Me._CosF.Value
@@ -57,7 +57,7 @@ Namespace Products
             End Set
         End Property
 
-        Private _efficiency As TDoubleU = New TDoubleU(0, , "η", "N2", 0.5, 1, 1,, , True,, CType(1, SchemaInfo.PropType))
+        Private _efficiency As TDoubleU = New TDoubleU(0, , "η", "N2", 0.5, 1, 1,, , True,, SchemaInfo.PropType.NumericUpDown)
         Public Property efficiency As Double
             Get
                 Return Me._efficiency.Value
@@ -67,7 +67,7 @@ Namespace Products
             End Set
         End Property
 
-        Private _mm2 As TDoubleU = New TDoubleU(0, , "S", "N2", 1, Decimal.MaxValue, 1,, , True,, CType(1, SchemaInfo.PropType))
+        Private _mm2 As TDoubleU = New TDoubleU(0, , "S", "N2", 1, Decimal.MaxValue, 1,, , True,, SchemaInfo.PropType.NumericUpDown)
         Public Property Mm2 As Double
             Get
                 Return Me._mm2.Value
@@ -92,8 +92,8 @@ Namespace Products
         End Sub
 
 #Region " Methods "
-        Private _hpSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0,, "N2", Decimal.MinValue, Decimal.MaxValue, 1,, , False,, CType(20, SchemaInfo.PropType))
-        Private _I_nSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "In", "N2", Decimal.MinValue, Decimal.MaxValue, 1,, , False,, CType(20, SchemaInfo.PropType))
+        Private _hpSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0,, "N2", Decimal.MinValue, Decimal.MaxValue, 1,, , False,, SchemaInfo.PropType.Undefined)
+        Private _I_nSchema As SchemaInfo = SchemaInfo.GetSchemaInfo(0, "In", "N2", Decimal.MinValue, Decimal.MaxValue, 1,, , False,, SchemaInfo.PropType.Undefined)
         Private _I_nUnit As Integer = 4101
 
         Public Function GetModel2DFigures(ByVal Document As VelmeMex.Drawings.Document, ByVal point As VelmeMex.Geometry.Point, ByVal angleInRads As Double, ByVal LengthUnit As Integer, ByVal penColor As System.Drawing.Color, ByVal fillColor As System.Drawing.Color) As System.Collections.Generic.List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
