@@ -19,8 +19,8 @@ Namespace Installations.Reports
         Private Function ELOTOpticalInspection() As Documents.Table
             ' One width per column, four per block (number, label, good, no). The twelve values
             ' sum to 100, and every row below must fill exactly twelve columns.
-            Dim PadNetWidth As Single() = {4, 21, 4, 4, 4, 22, 4, 4, 4, 21, 4, 4}
-            Dim OpticalInspection As Documents.Table = New Documents.Table(PageNetWidth, PadNetWidth)
+            Dim ColumnsWidths As Single() = {4, 21, 4, 4, 4, 22, 4, 4, 4, 21, 4, 4}
+            Dim OpticalInspection As Documents.Table = New Documents.Table(PageNetWidth, ColumnsWidths)
 
             ' Collects the "no" cells of the first two blocks. They get a right border later to
             ' separate the blocks. The third block sits against the outer edge, so its "no" cells

@@ -32,7 +32,7 @@ Partial Class InspectionProtocol
         ' Collects the "no" cells of the first two groups, which sit on the boundary between
         ' groups and get a thin right border at the end. The third group's "no" cells are left out
         ' because they lie on the outer edge.
-        Dim tmpNallalike As New List(Of VelmeMex.Documents.Table.Cell)
+        Dim BorderCells As New List(Of VelmeMex.Documents.Table.Cell)
 
         With tbl
             ' The other header cells fill ten columns, so this title has to cover the first two
@@ -43,13 +43,13 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell("καλά")
-            tmpNallalike.Add(.AddCell("όχι"))
+            BorderCells.Add(.AddCell("όχι"))
             ' Empty cells over the number and description columns of the second group, keeping its
             ' "good"/"no" headers above its boxes.
             .AddCell("")
             .AddCell("")
             .AddCell("καλά")
-            tmpNallalike.Add(.AddCell("όχι"))
+            BorderCells.Add(.AddCell("όχι"))
             .AddCell("")
             .AddCell("")
             .AddCell("καλά")
@@ -63,7 +63,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_1yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_1no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_1no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.5.")
@@ -71,7 +71,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_5yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_5no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_5no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.9.")
@@ -87,7 +87,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_2yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_2no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_2no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.6.")
@@ -95,7 +95,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_6yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_6no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_6no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.10.")
@@ -111,7 +111,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_3yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_3no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_3no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.7.")
@@ -119,7 +119,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_7yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_7no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_7no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.11.")
@@ -135,7 +135,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_4yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_4no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_4no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.8.")
@@ -143,7 +143,7 @@ Partial Class InspectionProtocol
             .Cell_ActiveStyle = Arial10
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Center
             .AddCell(CheckBox(_IP.OpticalCheck_1_8yes))
-            tmpNallalike.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_8no)))
+            BorderCells.Add(.AddCell(CheckBox(_IP.OpticalCheck_1_8no)))
             .Cell_ActiveStyle = Arial6
             .Cell_ActiveHorizontalAlignment = VelmeMex.Documents.Style.HorizontalAlignments.Right
             .AddCell("1.12.")
@@ -162,7 +162,7 @@ Partial Class InspectionProtocol
         ' the ones kept on the edges they touch.
         tbl.ApplyExternalCellBorders(0.04, True)
 
-        For Each nNallalike As VelmeMex.Documents.Table.Cell In tmpNallalike
+        For Each nNallalike As VelmeMex.Documents.Table.Cell In BorderCells
             nNallalike.BorderRight = 0.02
         Next nNallalike
 
