@@ -36,7 +36,7 @@ Namespace Installations.Reports
                         Sub(cell As Documents.Table.Cell)
                             ' Only single-row cells get the fixed height. Cells spanning several
                             ' rows keep their own height.
-                            If cell.RowSpan = 1 Then cell.FixedHeight = 0.5
+                            If cell.RowSpan = 1 Then cell.FixedHeight = CELL_FIXED_HEIGHT
                         End Sub)
                     RowCounter += 1
                     ' Panel headings, incomer rows and circuit rows all count toward the same
@@ -87,7 +87,7 @@ Namespace Installations.Reports
                 Details.AddCell(Circuit.Measurement.Deviation.ToString)
                 Details.LastRowCells.ForEach(
                     Sub(cell As Documents.Table.Cell)
-                        If cell.RowSpan = 1 Then cell.FixedHeight = 0.5
+                        If cell.RowSpan = 1 Then cell.FixedHeight = CELL_FIXED_HEIGHT
                     End Sub)
                 RowCounter += 1
                 If RowCounter >= MAX_ROWS_SECOND_PAGE Then
@@ -114,7 +114,7 @@ Namespace Installations.Reports
                     Details.AddCell(Circuit.Measurement.Deviation.ToString)
                     Details.LastRowCells.ForEach(
                         Sub(cell As Documents.Table.Cell)
-                            If cell.RowSpan = 1 Then cell.FixedHeight = 0.5
+                            If cell.RowSpan = 1 Then cell.FixedHeight = CELL_FIXED_HEIGHT
                         End Sub)
                     CircuitNo += 1
                     RowCounter += 1
@@ -132,7 +132,7 @@ Namespace Installations.Reports
             Do Until Details.Rows.Count > MAX_ROWS_SECOND_PAGE
                 Details.AddCells(New String() {"", "", "", "", "", "", "", "", "", "", "", "", "", "", "", ""})
                 For Each cell In Details.LastRowCells
-                    If cell.RowSpan = 1 Then cell.FixedHeight = 0.5
+                    If cell.RowSpan = 1 Then cell.FixedHeight = CELL_FIXED_HEIGHT
                 Next
             Loop
             SetBordersAndAddToContent(Details)

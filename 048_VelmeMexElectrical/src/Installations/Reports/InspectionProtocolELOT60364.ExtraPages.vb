@@ -111,7 +111,7 @@ Namespace Installations.Reports
                                  ' Only cells spanning a single row are fixed to 0.5. Cells
                                  ' spanning more rows keep their own height.
                                  If cell.RowSpan = 1 Then
-                                   cell.FixedHeight = 0.5F
+                                   cell.FixedHeight = CELL_FIXED_HEIGHT
                                  End If
                                End Sub)
 
@@ -156,7 +156,7 @@ Namespace Installations.Reports
           'For Centralized Protocol
           t.LastRowCells.ForEach(Sub(cell)
                                    If cell.RowSpan = 1 Then
-                                     cell.FixedHeight = 0.5F
+                                     cell.FixedHeight = CELL_FIXED_HEIGHT
                                    End If
                                  End Sub)
 
@@ -218,7 +218,7 @@ Namespace Installations.Reports
             'For Centralized Protocol
             t.LastRowCells.ForEach(Sub(cell)
                                      If cell.RowSpan = 1 Then
-                                       cell.FixedHeight = 0.5F
+                                       cell.FixedHeight = CELL_FIXED_HEIGHT
                                      End If
                                    End Sub)
 
@@ -266,7 +266,7 @@ Namespace Installations.Reports
                 'For Centralized Protocol
                 t.LastRowCells.ForEach(Sub(cell)
                                          If cell.RowSpan = 1 Then
-                                           cell.FixedHeight = 0.5F
+                                           cell.FixedHeight = CELL_FIXED_HEIGHT
                                          End If
                                        End Sub)
 
@@ -281,7 +281,7 @@ Namespace Installations.Reports
       ' example, with NoOfEmptyRows = 20 and 12 rows, 10 rows are added, giving 22. A table with
       ' more rows is left as it is.
       If (t.Rows.Count - 2) <= NoOfEmptyRows Then
-        t.AddRowsWithEmptyCellsWithFixedHeight(NoOfEmptyRows - t.Rows.Count + 2, 0.5F)
+        t.AddRowsWithEmptyCellsWithFixedHeight(NoOfEmptyRows - t.Rows.Count + 2, CELL_FIXED_HEIGHT)
       End If
 
       SetBordersAndAddToContent(t)
