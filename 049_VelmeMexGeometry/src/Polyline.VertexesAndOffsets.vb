@@ -418,7 +418,7 @@ Partial Public Class Polyline
         Next
     End Sub
 
-    Public Shared Function GetDebugString(p As Polyline, Optional color As Color = Nothing, Optional lineWeight As VdConstLineWeight = CType(0, VdConstLineWeight), Optional decimals As Integer = 5) As String
+    Public Shared Function GetDebugString(p As Polyline, Optional color As Color = Nothing, Optional lineWeight As VdConstLineWeight = VdConstLineWeight.LW_0, Optional decimals As Integer = 5) As String
         Dim d As String = "polyline "
         For Each v As Geometry.Vertex In p.Vertexes
             d &= v.DebugString(decimals:=decimals) & " "
@@ -437,7 +437,7 @@ Partial Public Class Polyline
     End Property
 
     Public ReadOnly Property DebugString(Optional ByVal Color As Color = Nothing,
-                                         Optional ByVal LineWeight As VdConstLineWeight = CType(0, VdConstLineWeight),
+                                         Optional ByVal LineWeight As VdConstLineWeight = VdConstLineWeight.LW_0,
                                          Optional ByVal decimals As Integer = 5) As String
         Get
             Return Polyline.GetDebugString(Me, Color, LineWeight, decimals)
@@ -450,7 +450,7 @@ Partial Public Class Polyline
         End Get
     End Property
 
-    Public Sub DebugDraw(Optional ByVal color As Color = Nothing, Optional lineWeight As VdConstLineWeight = CType(0, VdConstLineWeight))
+    Public Sub DebugDraw(Optional ByVal color As Color = Nothing, Optional lineWeight As VdConstLineWeight = VdConstLineWeight.LW_0)
         ' Color.Empty means no color was given, so a cycling color is used to tell drawings apart.
         If color = Nothing Then color = Geometry.Debug.CycledColor
         Geometry.Debug.DebugDraw("polyline", Me.DebugString(color, lineWeight))
