@@ -97,9 +97,9 @@ Partial Public Class Polyline
         Dim p As vdPolyline = Me.ToVdPolyline(Nothing, Nothing, VdConstLineWeight.LW_0, ClosedFlagArgument.LeaveAsIs, Nothing, False, "", Nothing)
         p.Transformby(m)
         For i = 0 To p.VertexList.Count - 1
-            _Vertexes(i).X = CType(p.VertexList(i), gPoint).x
-            _Vertexes(i).Y = CType(p.VertexList(i), gPoint).y
-            _Vertexes(i).Z = CType(p.VertexList(i), gPoint).z
+            _Vertexes(i).X = p.VertexList(i).x
+            _Vertexes(i).Y = p.VertexList(i).y
+            _Vertexes(i).Z = p.VertexList(i).z
         Next
     End Sub
 
@@ -210,7 +210,7 @@ Partial Public Class Polyline
     Private Shared Function VdPolylineString(d As vdPolyline) As String
         Dim s = ""
         For Each v1 As VectorDraw.Geometry.Vertex In d.VertexList
-            s &= CType(v1, gPoint).x.ToString & ";" & CType(v1, gPoint).y.ToString & ";" & CType(v1, gPoint).z.ToString & "  #  "
+            s &= v1.x.ToString & ";" & v1.y.ToString & ";" & v1.z.ToString & "  #  "
         Next
         ' Drops the trailing "  #  " separator. With no vertexes, the length would be negative
         ' and Substring throws.
@@ -551,7 +551,7 @@ Partial Public Class Polyline
     Public Function Equals3D(other As Polyline, Optional threshold As Double = 0.001) As Boolean
         If Vertexes.Count <> other.Vertexes.Count Then Return False
         For i = 0 To Vertexes.Count - 1
-            If Not Vertexes(i).Equals3D(CType(other.Vertexes(i), Point), threshold) Then Return False
+            If Not Vertexes(i).Equals3D(other.Vertexes(i), threshold) Then Return False
         Next
         Return True
     End Function
@@ -566,7 +566,7 @@ Partial Public Class Polyline
         If Vertexes.Count <> other.Vertexes.Count Then Return False
         For i = 0 To Vertexes.Count - 1
             ' Compares in order with a fixed tolerance of 0.001 on X and Y.
-            If Not Vertexes(i).Equals2D(CType(other.Vertexes(i), Point), 0.001) Then Return False
+            If Not Vertexes(i).Equals2D(other.Vertexes(i), 0.001) Then Return False
         Next
         Return True
     End Function
