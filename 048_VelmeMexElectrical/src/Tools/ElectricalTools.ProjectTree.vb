@@ -164,10 +164,10 @@ Namespace Tools
                         ' Power is held in W and shown in kW with two decimals, e.g. 2500 gives
                         ' "P=2.50 kW".
                         If es.Power > 0 Then PowerText = " P=" & (es.Power / 1000).ToString("N2") & " kW"
-                        Dim EymbolNode As TreeNode = TargetNode.Nodes.Add("CABLE", es.Name & PowerText, "Cable", "Cable")
+                        Dim eSymbolNode As TreeNode = TargetNode.Nodes.Add("CABLE", es.Name & PowerText, "Cable", "Cable")
                         ' This tag holds the symbol's name as a String, unlike cable nodes, which
                         ' carry the CableLine.
-                        EymbolNode.Tag = es.Name
+                        eSymbolNode.Tag = es.Name
                         DoneSymbols.Add(es)
                     Next
                     colNode.Text = cs.SingleLineNo & " - " & cs.Name & " - P=" & (ActivePowerAssigned / 1000).ToString("N2") & " kW"
@@ -194,8 +194,8 @@ Namespace Tools
                             CableUnassigned += ca.CableLength
                         End If
                         If TargetNode Is Nothing Then Continue For
-                        Dim EymbolNode_c As TreeNode = TargetNode.Nodes.Add("CABLE", "L=" & ca.CableLength.ToString("N2") & " " & Building.LengthUnitDescription, "Cable", "Cable")
-                        EymbolNode_c.Tag = ca
+                        Dim cableNode As TreeNode = TargetNode.Nodes.Add("CABLE", "L=" & ca.CableLength.ToString("N2") & " " & Building.LengthUnitDescription, "Cable", "Cable")
+                        cableNode.Tag = ca
                         DoneCables.Add(ca)
                     Next
                     colNode_c.Text = cs.SingleLineNo & " - " & cs.Name & " - L=" & CableAssigned.ToString("N2") & " " & Building.LengthUnitDescription

@@ -82,10 +82,10 @@ Partial Public Class frmIEC60364SelectCable
         ' st ends as the item matching the current method number, or the first item if none
         ' matches. It stays Nothing when no method is permitted.
         For Each im In _Grouping.PermitedInstallationMethodItemNos
-            Dim caburt As GroupingIEC60364 = CType(ActiveCable.Grouping, GroupingIEC60364)
+            Dim cableGrouping As GroupingIEC60364 = CType(ActiveCable.Grouping, GroupingIEC60364)
             StList.Add(New WindowsForms.frmSelectFromList.ListItem(im.ToString,
                             im.ToString,
-                            GroupingIEC60364.GetInstallationMethodItemNoName(im, ActiveCable.Grouping.CablePoles, caburt.VoidHeight),
+                            GroupingIEC60364.GetInstallationMethodItemNoName(im, ActiveCable.Grouping.CablePoles, cableGrouping.VoidHeight),
                             "icon here",
                             GroupingIEC60364.GetImageForInstallationMethodItemNo(im)))
             If _Grouping.InstallationMethodItemNo = im Then st = StList(StList.Count - 1)
