@@ -424,8 +424,7 @@ Namespace Tools
                     Dim es As eSymbol = CType(l, eSymbol)
                     If es.ToolCollection = SymbolCategory.Pinakes Then Continue For
                     If es.Room Is Nothing Then Continue For
-                    ' Both sides are cast to Element so Is compares the same references.
-                    If CType(es.Room, Element) Is CType(r, Element) Then Symbols.Add(es)
+                    If es.Room Is r Then Symbols.Add(es)
                 End If
             Next
             Return Symbols

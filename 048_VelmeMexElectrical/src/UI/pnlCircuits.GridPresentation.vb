@@ -380,7 +380,7 @@ Partial Public Class pnlCircuits
     Private Sub GridBig_InitializeGroupByRow(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeGroupByRowEventArgs) Handles GridCircuits.InitializeGroupByRow
         ' With CheckOnExpand, the expansion indicator is shown until the row is expanded, then
         ' depends on whether it has children.
-        CType(e.Row, Infragistics.Win.UltraWinGrid.UltraGridRow).ExpansionIndicator = Infragistics.Win.UltraWinGrid.ShowExpansionIndicator.CheckOnExpand
+        e.Row.ExpansionIndicator = Infragistics.Win.UltraWinGrid.ShowExpansionIndicator.CheckOnExpand
         ' The group caption comes from the parent bus bar of the group's first circuit row.
         e.Row.Description = DirectCast(e.Row.Rows(0).ListObject, Electrical.Elements.Circuit).ParentBusBar.Name
 
