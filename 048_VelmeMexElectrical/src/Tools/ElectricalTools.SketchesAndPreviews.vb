@@ -39,8 +39,7 @@ Partial Public Class ElectricalTools
         ElseIf TypeOf l Is Electrical.Elements.CableLine Then
             Dim cl As Electrical.Elements.CableLine = l
             cl.UpdateGeometry()
-            Dim lineSketch As Sketch = Sketches.Sketcher.GetCableLineSketch(d, l, Selected, SketchType)
-            Return lineSketch
+            Return Sketches.Sketcher.GetCableLineSketch(d, l, Selected, SketchType)
         ElseIf TypeOf l Is Electrical.Elements.PVStringFloorPlan Then
             Dim pf As Electrical.Elements.PVStringFloorPlan = l
             pf.UpdateGeometry()
