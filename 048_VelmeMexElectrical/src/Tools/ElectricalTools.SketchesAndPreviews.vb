@@ -121,9 +121,9 @@ Partial Public Class ElectricalTools
 
     Public Function GetFloorLegendPreview(vd As vdControls.vdFramedControl, DownPoint As Architectural.Elements.aPoint, CurrentPoint As Architectural.Elements.aPoint, FloorLegend As Architectural.Elements.FloorLegend) As List(Of vdPrimaries.vdFigure)
         Dim figs As New List(Of vdPrimaries.vdFigure)
-        ' Any Type other than 78 is handled as a move, which keeps the size and shifts the box by
+        ' Any Type other than FloorLegendCorner is handled as a move, which keeps the size and shifts the box by
         ' the drag vector.
-        If DownPoint.Type = 78 Then 'If the operation is resize
+        If DownPoint.Type = aPoint.PointType.FloorLegendCorner Then 'If the operation is resize
             ' Dividing by Scale turns the drawn size back into the unscaled size, so the factors
             ' below are new scales, not ratios of old to new.
             Dim FLtotalLength As Double = FloorLegend.BoundingBox.Width / FloorLegend.Scale 'total bounding box width  of Legend (unscalled of course)
@@ -161,8 +161,8 @@ Partial Public Class ElectricalTools
     End Function
     Public Function GetFloorStampPreview(vd As vdControls.vdFramedControl, DownPoint As Architectural.Elements.aPoint, CurrentPoint As Architectural.Elements.aPoint, FloorStamp As Architectural.Elements.FloorStamp) As List(Of vdPrimaries.vdFigure)
         Dim figs As New List(Of vdPrimaries.vdFigure)
-        ' Same as the legend preview: 78 means resize, any other Type means move.
-        If DownPoint.Type = 78 Then 'If the operation is resize
+        ' Same as the legend preview: FloorLegendCorner means resize, any other Type means move.
+        If DownPoint.Type = aPoint.PointType.FloorLegendCorner Then 'If the operation is resize
 
             Dim FLtotalLength As Double = FloorStamp.BoundingBox.Width / FloorStamp.Scale 'total bounding box width  of Legend (unscalled of course)
             Dim FLtotalHeight As Double = FloorStamp.BoundingBox.Height / FloorStamp.Scale ' total bounding box height of Legend

@@ -17,7 +17,7 @@ Partial Public Class pnlNodeData
         ' The feeder library is rebuilt on every show, so each time the panel appears it starts
         ' from a fresh Feeders object rather than the previous one.
         If Visible Then
-            _UserFeeders = New Feeders(CType(9999, LibraryType), Nothing)
+            _UserFeeders = New Feeders(LibraryType.User, Nothing)
             ' Favorites are resolved against the shared library only after the user library has
             ' been created.
             _UserFeeders.ResolveFavorites(Feeders.SharedLib())
