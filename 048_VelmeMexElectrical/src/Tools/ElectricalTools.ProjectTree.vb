@@ -219,11 +219,11 @@ Namespace Tools
                     ' The change sets the floor name to its current value. The data stays the
                     ' same, but the legend is still marked changed and resketched. This needs
                     ' sym.Floor to be non-null.
-                    If change.ChangeType = 0 OrElse change.ChangeType = 1 Then FloorChanges.Add(New UndoableChange(sym.Floor.Legend, NameOf(Floor.Name), sym.Floor.Name, sym.Floor.Name, Nothing, ""))
+                    If change.ChangeType = UndoableChange.ChangeTypes.AddObject OrElse change.ChangeType = UndoableChange.ChangeTypes.DeleteObject Then FloorChanges.Add(New UndoableChange(sym.Floor.Legend, NameOf(Floor.Name), sym.Floor.Name, sym.Floor.Name, Nothing, ""))
                 End If
 
                 'if a room is added, find the symbols inside it and offer to assign them to the room
-                If TypeOf change.DataObject Is Room AndAlso change.ChangeType = 0 Then
+                If TypeOf change.DataObject Is Room AndAlso change.ChangeType = UndoableChange.ChangeTypes.AddObject Then
                     Dim roomlessSymbols As New List(Of eSymbol)
                     Dim Room As Room = CType(change.DataObject, Room)
                     For Each floorElement As Element In Room.Floor.FloorElements

@@ -31,7 +31,7 @@ Partial Public Class ElectricalTools
     ''' Geometry is brought up to date before the sketch is built, except for eSymbol, where
     ''' UpdateGeometry runs after its sketch is built.
     ''' </summary>
-    Public Function GetSketch(d As vdDocument, l As Architectural.Elements.Element, Selected As Boolean, forFloor As Floor, Optional SketchType As Sketcher2D.SketchType = 1) As Sketch Implements IEditingTools.GetSketch
+    Public Function GetSketch(d As vdDocument, l As Architectural.Elements.Element, Selected As Boolean, forFloor As Floor, Optional SketchType As Sketcher2D.SketchType = Sketcher2D.SketchType.Normal) As Sketch Implements IEditingTools.GetSketch
         If TypeOf l Is Electrical.Elements.eSymbol Then
             Dim symbolSketch As Sketch = Sketches.Sketcher.GetSymbolSketch(d, TryCast(l, Electrical.Elements.eSymbol), Selected, _project.Building.LengthUnit, SketchType)
             l.UpdateGeometry()
