@@ -62,7 +62,7 @@ Partial Public Class pnlCircuits
 
             ' When the running application's Id is 20, the PE and short-circuit check columns are
             ' hidden.
-            If VelmeMex.Applications.Application.Current.Id = 20 Then
+            If VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalInst Then
                 .Columns("Circuit.Cable.I2t").Hidden = True
                 .Columns("Circuit.Cable.k2S2").Hidden = True
                 .Columns("Circuit.Cable.cpc_min_mm2").Hidden = True
@@ -154,7 +154,7 @@ Partial Public Class pnlCircuits
 
             ' When the Id is 21, Ir gets a cell button that calls EditActiveCircuitCable. The cell
             ' itself stays NoEdit, so the button is the only way to change it.
-            If VelmeMex.Applications.Application.Current.Id = 21 Then 'Allow grid changes to cable current.
+            If VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then 'Allow grid changes to cable current.
                 .Columns("Circuit.Cable.Ir").Style = ColumnStyle.EditButton
                 .Columns("Circuit.Cable.Ir").ButtonDisplayStyle = Infragistics.Win.UltraWinGrid.ButtonDisplayStyle.Always
                 .Columns("Circuit.Cable.Ir").CellButtonAppearance.Image = Imaging.Utils.GetImage("Common\cable16.png")

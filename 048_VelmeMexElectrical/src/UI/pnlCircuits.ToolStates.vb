@@ -252,14 +252,14 @@ Namespace UI
 
             ' Cable data and cable report are shown only when Application.Current.Id is 21. Their
             ' enabled state still follows the active circuit.
-            ToolSet.GetTool("CableData").Visible = Application.Current.Id = 21
-            cmnuImgCableData.Visible = Application.Current.Id = 21
+            ToolSet.GetTool("CableData").Visible = Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
+            cmnuImgCableData.Visible = Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
             ToolSet.GetTool("CableData").Enabled = ActiveCircuit IsNot Nothing
             cmnuImgCableData.Enabled = ActiveCircuit IsNot Nothing
 
 
-            ToolSet.GetTool("CableReport").Visible = Application.Current.Id = 21
-            cmnuImgCableReport.Visible = Application.Current.Id = 21
+            ToolSet.GetTool("CableReport").Visible = Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
+            cmnuImgCableReport.Visible = Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
             ToolSet.GetTool("CableReport").Enabled = ActiveCircuit IsNot Nothing
             cmnuImgCableReport.Enabled = ActiveCircuit IsNot Nothing
 

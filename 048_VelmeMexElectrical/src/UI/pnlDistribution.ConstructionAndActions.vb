@@ -129,7 +129,7 @@ Partial Public Class pnlDistribution
 
             Dim oControl As IDistributionControl = Nothing
             If TypeOf MyTree.SelectedNode.Tag Is LoadCriticality.LoadCriticalities Then
-                If VelmeMex.Applications.Application.Current.Id = 21 Then
+                If VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then
                     ' Reading this property also sets ActiveSupplyCategory on the absorbed-power
                     ' view.
                     AbsorbedPowerInterface.ActiveSupplyCategory = CType(MyTree.SelectedNode.Tag, LoadCriticality.LoadCriticalities)

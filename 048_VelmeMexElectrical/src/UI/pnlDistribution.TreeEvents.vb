@@ -376,7 +376,7 @@ Partial Public Class pnlDistribution
 			cmnuDeleteMaterial.Enabled = IsExtraIncomer OrElse ActiveMaterial.ItemWithMaterials.Materials.Count > 1
 
 			If ActiveMaterial.LibMaterial IsNot Nothing Then
-				cmnuMCCBSettings.Visible = VelmeMex.Applications.Application.Current.Id = 21 AndAlso ActiveMaterial.LibMaterial.IsOverCurrentProtectiveDevice
+				cmnuMCCBSettings.Visible = VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign AndAlso ActiveMaterial.LibMaterial.IsOverCurrentProtectiveDevice
 			Else
 				cmnuMCCBSettings.Visible = False
 			End If

@@ -43,7 +43,7 @@ Partial Public Class pnlDistribution
         ElseIf MyTree.SelectedNode.Tag.GetType Is GetType(LoadCriticality.LoadCriticalities) Then
             ' The absorbed-power view is used only when the current application Id is 21. Any
             ' other application shows node data for a criticality node.
-            If VelmeMex.Applications.Application.Current.Id = 21 Then
+            If VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then
                 ' The selected criticality must be set before the panel becomes active, because
                 ' UpdateControls at the end of SetView reads the panel's state.
                 AbsorbedPowerInterface.ActiveSupplyCategory = MyTree.SelectedNode.Tag

@@ -27,7 +27,7 @@ Partial Public Class pnlIncomer
 
         If Me.ActivePinakas Is Nothing Then Exit Sub
 
-        Me.ButtonSeeIncomerCable.Visible = (VelmeMex.Applications.Application.Current.Id = 21)
+        Me.ButtonSeeIncomerCable.Visible = (VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign)
 
         Me.CheckIbFromTrafoKVA.Visible = Me.ActivePinakas.IsParentNodeTransformer(0)
 
@@ -86,7 +86,7 @@ Partial Public Class pnlIncomer
                     Me.GroupAbsorbedPower2.Visible = False
                     Me.GroupAbsorbedPower3.Visible = True
                 Else
-                    If VelmeMex.Applications.Application.Current.Id = 21 Then
+                    If VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then
                         Me.GroupAbsorbedPower1.Visible = True
                         Me.GroupAbsorbedPower2.Visible = False
                         Me.GroupAbsorbedPower3.Visible = False

@@ -159,11 +159,11 @@ Partial Public Class pnlIncomer
 
     Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
         ' Print and PDF are offered only when the running application's Id is 21.
-        Return Application.Current.Id = 21
+        Return Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
     End Function
 
     Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
-        Return Application.Current.Id = 21
+        Return Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
     End Function
 
     Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG

@@ -39,7 +39,7 @@ Partial Public Class pnlNodeData
         Select Case cmd.ToLowerInvariant
             Case "print", "preview", "distribution-print", "distribution-pdf"      'Αποτελέσματα πίνακα
                 'κ20 δεν επιτρέπεται η print χωριστά στον πίνακα 
-                If VelmeMex.Applications.Application.Current.Id = 20 Then Return False
+                If VelmeMex.Applications.Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalInst Then Return False
                 'Εξασφάλιση Πίνακα
                 If ActivePinakas Is Nothing Then Return False
                 Dim Report As VelmeMex.Documents.Document
@@ -115,7 +115,7 @@ Partial Public Class pnlNodeData
 
             Case "distribution-todrawing"    'Υποδείγματα Schema Diagram
                 'κ21 δεν επιτρέπετε
-                If Application.Current.Id = 21 Then Return False
+                If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then Return False
 
                 ' Add all files in Distribution to Drawings
                 If Not _pnlDistribution.ActiveNode Is Nothing Then
@@ -393,11 +393,11 @@ Partial Public Class pnlNodeData
     End Function
 
     Public Function CanPrint() As Boolean Implements IDistributionControl.CanPrint
-        Return Application.Current.Id = 21
+        Return Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
     End Function
 
     Public Function CanProducePDF() As Boolean Implements IDistributionControl.CanProducePDF
-        Return Application.Current.Id = 21
+        Return Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
     End Function
 
     Public Function CanProduceDWG() As Boolean Implements IDistributionControl.CanProduceDWG

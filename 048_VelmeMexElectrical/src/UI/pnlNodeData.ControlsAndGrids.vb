@@ -162,7 +162,7 @@ Partial Public Class pnlNodeData
 #Region "Methods: Enable Disable Controls"
     Private Sub EnableDisableControls()
         ' The print-comments check is shown only when the running application's Id is 21.
-        checkPrintCommentsFlag.Visible = Application.Current.Id = 21
+        checkPrintCommentsFlag.Visible = Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign
 
 
         'Εδώ είναι η άθλια λογική αποφάσεων στα πεδία δεδομένων ανάλογα με το τι έχει επιλεγεί:
@@ -453,7 +453,7 @@ Partial Public Class pnlNodeData
 
 
         'Ομάδα Groups 2
-        If Application.Current.Id = 21 Then
+        If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then
             ' For application Id 21, subpanel power is one column per group. Other applications
             ' split it into lights, sockets and motors from subpanels.
             Grids.AddGroup(layout, "Group_InstalledPower", Me("Group_InstalledPower"),
