@@ -46,7 +46,7 @@ Namespace UI
                 Case "print", "preview", "distribution-pdf", "distribution-print"
 
                     ' Refused for this application Id before any document is built.
-                    If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalInst Then Return False
+                    If Application.Current.Id = 20 Then Return False
 
                     Dim doc As VelmeMex.Documents.Document = New VelmeMex.Documents.Document("", Template.Reports, "VelmeMex", "", "", Date.Now)
                     doc.IsPrintRestricted = Not License.Instance.Restrictions.CanPrint
@@ -97,7 +97,7 @@ Namespace UI
 
                 Case "distribution-todrawing"
                     ' Refused for this application Id.
-                    If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then Return False
+                    If Application.Current.Id = 21 Then Return False
                     If _pnlDistribution.ActiveNode IsNot Nothing Then
                         Dim _proj As Object = Nothing
                         ' A handler is expected to fill _proj. If none does, or it is not a

@@ -120,7 +120,7 @@ Partial Class pnlIncomer
     Public Function Action(ByVal cmd As String, Optional ByVal arg As Object = Nothing) As Boolean Implements IReceivesActions.Action
         Select Case cmd.ToLowerInvariant
             Case "print", "preview", "distribution-print", "distribution-pdf" 'distribution preview incomer report 
-                If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalInst Then Return False
+                If Application.Current.Id = 20 Then Return False
                 'Create the report document
                 Dim d As New Documents.Document("", _
                                        Documents.Template.Reports("", Nothing), "VelmeMex", "", "", Date.Now, "", True)
@@ -163,7 +163,7 @@ Partial Class pnlIncomer
                 End If
 
             Case "distribution-todrawing"
-                If Application.Current.Id = VelmeMex.Applications.MainForms.AppType.ElectricalDesign Then Return False
+                If Application.Current.Id = 21 Then Return False
                 If Not (_pnlDistribution.ActiveNode Is Nothing) Then
                     ' A listener is expected to set arg_ to the project's DrawingsFolder. If none
                     ' does, nothing is added. The drawing is keyed by the active node's name.
