@@ -117,10 +117,10 @@ Partial Public Class HeatingProject
 
         ' A radiator with a table but no Model still has its table replaced by the default; Model
         ' itself is never set here.
-        Dim RemovedElements = Building.Elements.OfType(Of Elements.Radiator).Where(Function(r) r.Model Is Nothing OrElse r.ModelTable Is Nothing).ToList
+        Dim RadiatorsWithoutModel = Building.Elements.OfType(Of Elements.Radiator).Where(Function(r) r.Model Is Nothing OrElse r.ModelTable Is Nothing).ToList
 
-        If RemovedElements.Any Then
-            RemovedElements.ForEach(Sub(r) r.ModelTable = Me.DefaultRadiatorTable)
+        If RadiatorsWithoutModel.Any Then
+            RadiatorsWithoutModel.ForEach(Sub(r) r.ModelTable = Me.DefaultRadiatorTable)
         End If
 
     End Sub

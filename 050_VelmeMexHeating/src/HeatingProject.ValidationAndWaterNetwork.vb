@@ -86,13 +86,13 @@ Partial Public Class HeatingProject
         Dim connectionPipesReferencingNonexistentPipeRoutes = Building.Elements.OfType(Of Elements.ConnectionPipe) _
                                                                            .Where(Function(p) p.PipeRoute IsNot Nothing AndAlso Not PipeRoutes.Contains(p.PipeRoute)) _
                                                                            .ToList
-        Dim largestUnderfloorCircuitsReferencingNonexistentPipeRoutes = Building.Elements.OfType(Of Elements.UnderfloorCircuit) _
+        Dim underfloorCircuitsReferencingNonexistentPipeRoutes = Building.Elements.OfType(Of Elements.UnderfloorCircuit) _
                                                                            .Where(Function(p) p.PipeRoute IsNot Nothing AndAlso Not PipeRoutes.Contains(p.PipeRoute)) _
                                                                            .ToList
         Dim underfloorCircuitsNotReferencingPipeRoutes = Building.Elements.OfType(Of Elements.UnderfloorCircuit).Where(Function(u) u.PipeRoute Is Nothing).ToList
 
         Return connectionPipesReferencingNonexistentPipeRoutes.Cast(Of Architectural.Elements.Element).
-            Concat(largestUnderfloorCircuitsReferencingNonexistentPipeRoutes).
+            Concat(underfloorCircuitsReferencingNonexistentPipeRoutes).
             Concat(underfloorCircuitsNotReferencingPipeRoutes)
     End Function
 
@@ -128,7 +128,7 @@ Partial Public Class HeatingProject
                     Dim _heatingPipe As Elements.ConnectionPipe = myNode.Item
                     If _heatingPipe.ToElement IsNot Nothing Then
                         Dim strIcon As String = GetElementIcon(_heatingPipe.ToElement)
-                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node, IsExistingElement As Boolean
+                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node, IsNewElement As Boolean
                         ' Fittings of Type 1 are nested under the pipe node and start a new
                         ' branch level. Every other element is added beside the pipe, under
                         ' the pipe's parent, so an unbranched run stays on one level.
@@ -145,8 +145,8 @@ Partial Public Class HeatingProject
                         ' under the root. An element reached a second time is still shown but
                         ' is not expanded again, which is what ends the walk when the network
                         ' loops back on itself.
-                        IsExistingElement = SupplyRootNode.GetNodesByName(newNode.Name).Count = 1
-                        If IsExistingElement Then Not_Used_LoadWaterSupplyNodes(SupplyRootNode, newNode)
+                        IsNewElement = SupplyRootNode.GetNodesByName(newNode.Name).Count = 1
+                        If IsNewElement Then Not_Used_LoadWaterSupplyNodes(SupplyRootNode, newNode)
                     End If
 
                 ' At a fitting, every connected pipe except the incoming one is followed as a
@@ -163,8 +163,8 @@ Partial Public Class HeatingProject
                             Else
                                 newNode = myNode.Parent.AddNode(_outPipe.Guid.ToString, _outPipe.Name, _outPipe, GetElementIcon(_outPipe))
                             End If
-                            Dim IsExistingElement As Boolean = SupplyRootNode.GetNodesByName(newNode.Name).Count = 1
-                            If IsExistingElement Then Not_Used_LoadWaterSupplyNodes(SupplyRootNode, newNode)
+                            Dim IsNewElement As Boolean = SupplyRootNode.GetNodesByName(newNode.Name).Count = 1
+                            If IsNewElement Then Not_Used_LoadWaterSupplyNodes(SupplyRootNode, newNode)
                         End If
                     Next
 
@@ -215,7 +215,7 @@ Partial Public Class HeatingProject
                     Dim _heatingPipe As Elements.ConnectionPipe = myNode.Item
                     If _heatingPipe.FromElement IsNot Nothing Then
                         Dim strIcon As String = GetElementIcon(_heatingPipe.FromElement)
-                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node, IsExistingElement As Boolean
+                        Dim newNode As VelmeMex.DataStructures.Tree(Of Object).Node, IsNewElement As Boolean
                         If TypeOf _heatingPipe.FromElement Is Piping.Elements.PipeFitting AndAlso DirectCast(_heatingPipe.FromElement, Piping.Elements.PipeFitting).Type = 1 Then
                             newNode = myNode.AddNode(_heatingPipe.FromElement.Guid.ToString, _heatingPipe.FromElement.Name, _heatingPipe.FromElement, strIcon)
                         Else
@@ -223,8 +223,8 @@ Partial Public Class HeatingProject
                         End If
                         newNode.Tag = _heatingPipe
 
-                        IsExistingElement = ReturnRootNode.GetNodesByName(newNode.Name).Count = 1
-                        If IsExistingElement Then Not_Used_LoadWaterReturnNodes(ReturnRootNode, newNode)
+                        IsNewElement = ReturnRootNode.GetNodesByName(newNode.Name).Count = 1
+                        If IsNewElement Then Not_Used_LoadWaterReturnNodes(ReturnRootNode, newNode)
                     End If
 
                 Case TypeOf myNode.Item Is Piping.Elements.PipeFitting ' Skip current pipe
@@ -239,8 +239,8 @@ Partial Public Class HeatingProject
                             Else
                                 newNode = myNode.Parent.AddNode(_outPipe.Guid.ToString, _outPipe.Name, _outPipe, GetElementIcon(_outPipe))
                             End If
-                            Dim IsExistingElement As Boolean = ReturnRootNode.GetNodesByName(newNode.Name).Count = 1
-                            If IsExistingElement Then Not_Used_LoadWaterReturnNodes(ReturnRootNode, newNode)
+                            Dim IsNewElement As Boolean = ReturnRootNode.GetNodesByName(newNode.Name).Count = 1
+                            If IsNewElement Then Not_Used_LoadWaterReturnNodes(ReturnRootNode, newNode)
                         End If
                     Next
 

@@ -110,9 +110,9 @@ Partial Public Class frmCalculateAndCheckProject
     Private Sub UpdateLegends()
         ' Only room coverage rate legends are refreshed; other legend types keep their cached
         ' contents.
-        Dim cr = _Project.Building.Elements.OfType(Of SymbolsLegend).Where(Function(s) s.Type = SymbolsLegend.LegendType.RoomCoverageRate).ToList
+        Dim coverageLegends = _Project.Building.Elements.OfType(Of SymbolsLegend).Where(Function(s) s.Type = SymbolsLegend.LegendType.RoomCoverageRate).ToList
         ' The cache is rebuilt from current results so the legend matches the latest calculation.
-        cr.ForEach(Sub(l) l.CachedContents = HeatCoolCoverageLegend.GetContentBase64(l))
+        coverageLegends.ForEach(Sub(l) l.CachedContents = HeatCoolCoverageLegend.GetContentBase64(l))
     End Sub
 
 #End Region

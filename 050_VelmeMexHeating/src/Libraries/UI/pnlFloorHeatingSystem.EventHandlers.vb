@@ -104,10 +104,10 @@ Namespace Libraries.UI
             ' Forward any data change
             RaiseEvent DataChanged(cmd, sender)
             Dim lChanged As Boolean = False
-            Dim lst As List(Of String) = New List(Of String) From {"iscoolingsystem", "va", "rb", "su", "lamda_e", "tcm", "thita_v", "thita_r", "thita_i", "qa"}
+            Dim propertiesToRefresh As List(Of String) = New List(Of String) From {"iscoolingsystem", "va", "rb", "su", "lamda_e", "tcm", "thita_v", "thita_r", "thita_i", "qa"}
             For Each c As UndoableChange In cmd.Changes
                 ' Names are compared in lower case, so the list entries must stay lower case.
-                If lst.Contains(c.PropertyName.ToLowerInvariant()) Then
+                If propertiesToRefresh.Contains(c.PropertyName.ToLowerInvariant()) Then
                     _Controls.Update("")
                     UpdateControls()
                 End If

@@ -248,7 +248,7 @@ Namespace Libraries.UI
             ' VA is read before the chart is built and written back after drawing, so showing the
             ' chart leaves the system with the VA it had before, even if building the chart
             ' changes it.
-            Dim x = CurrentFSystem.VA
+            Dim savedVA = CurrentFSystem.VA
             Dim fschart = CurrentFSystem.GetChart
 
             Dim chart As Drawings.Charts.LineChart = fschart
@@ -257,7 +257,7 @@ Namespace Libraries.UI
             If chart IsNot Nothing Then
                 chart.Draw(New Drawings.Document(Document), Nothing)
             End If
-            CurrentFSystem.VA = x
+            CurrentFSystem.VA = savedVA
             Document.ZoomExtents()
             Document.Redraw(True)
         End Sub
