@@ -247,15 +247,13 @@ Partial Public Class HeatingProject
 
     Public Function GetPipeTables(systemType As PipeTable.TubeType) As IEnumerable(Of PipeTable) Implements IProjectWithPiping.GetPipeTables
         Dim tables As Dictionary(Of PipeTable.TubeType, ExtendedList(Of PipeTable))
-        Dim result As ExtendedList(Of PipeTable)
         tables = New Dictionary(Of PipeTable.TubeType, ExtendedList(Of PipeTable)) From {
             {PipeTable.TubeType.FlexiblePipe, _FlexiblePipes},
             {PipeTable.TubeType.RigidPipe, _RigidPipes},
             {PipeTable.TubeType.FlexibleDuct, _FlexibleDucts}}
         ' The dictionary indexer throws KeyNotFoundException for any TubeType other than the
         ' three listed.
-        result = tables(systemType)
-        Return result
+        Return tables(systemType)
     End Function
 
     Public Sub ClearAllElements() Implements IProjectWithPiping.ClearAllElements

@@ -203,8 +203,7 @@ Partial Public Class HeatingProject
 
     Public ReadOnly Property ManifoldRadiators(manifold As Piping.Elements.Manifold) As IList(Of Elements.Radiator)
         Get
-            Dim radiatorList As New ExtendedList(Of Elements.Radiator)
-            Return radiatorList
+            Return New ExtendedList(Of Elements.Radiator)
         End Get
     End Property
 #End Region

@@ -249,9 +249,8 @@ Namespace Libraries.UI
             ' chart leaves the system with the VA it had before, even if building the chart
             ' changes it.
             Dim savedVA = CurrentFSystem.VA
-            Dim fschart = CurrentFSystem.GetChart
 
-            Dim chart As Drawings.Charts.LineChart = fschart
+            Dim chart As Drawings.Charts.LineChart = CurrentFSystem.GetChart
             ' With no chart the document stays empty, but it is still zoomed and redrawn so the
             ' old chart disappears.
             If chart IsNot Nothing Then
