@@ -34,7 +34,7 @@ Namespace Tools
             Next
             ' Only routes with at least one circuit on this floor contribute changes. A route with
             ' circuits elsewhere is skipped entirely.
-            For Each pr As PipeRoute In CType(_project, IProjectWithPiping).PipeRoutes.OfType(Of PipeRoute)().Where(Function(r) r.UnderFloorCircuits.Any(
+            For Each pr As PipeRoute In _project.PipeRoutes.OfType(Of PipeRoute)().Where(Function(r) r.UnderFloorCircuits.Any(
                                                                                                      Function(uf) uf.Floor Is cmd.Floor))
                 For Each c As UndoableChange In pr.DeUnderFloorHeat
                     cmd.Changes.Add(c)
