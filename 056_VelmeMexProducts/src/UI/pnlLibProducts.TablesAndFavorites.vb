@@ -388,7 +388,7 @@ Namespace UI
 			If n IsNot Nothing Then MyTree.SelectedNode = n
 		End Sub
 
-		Private Sub _xModels_ChangedData(sender As WindowsForms.XControl, cmd As Command) Handles _xTables.ChangedData
+		Private Sub _xTables_ChangedData(sender As WindowsForms.XControl, cmd As Command) Handles _xTables.ChangedData
 			Dim LastRevision As Date = DateTime.Now()
 
 			' The LastRevision stamp is appended to the incoming command, so undoing the edit also

@@ -338,7 +338,7 @@ Namespace UI
             _xGridSHGF.Update(Nothing)
         End Sub
 
-        Private Sub MyTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles WeatherFileTree.AfterSelect
+        Private Sub WeatherFileTree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles WeatherFileTree.AfterSelect
             ' The first matching Tag type wins. Nodes with other tags leave the visible grid
             ' unchanged.
             Select Case True

@@ -160,7 +160,7 @@ Partial Public Class pnlLocation
 
   End Sub
 
-  Private Sub MyTree_DockChanged(sender As Object, e As EventArgs) Handles WeatherFileTree.DockChanged
+  Private Sub WeatherFileTree_DockChanged(sender As Object, e As EventArgs) Handles WeatherFileTree.DockChanged
 
   End Sub
 
