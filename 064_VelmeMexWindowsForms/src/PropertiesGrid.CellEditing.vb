@@ -190,10 +190,10 @@ Partial Public Class PropertiesGrid
 #Region "ultraTree1_Mouseup"
 	Private Sub UltraTree_Mouseup(sender As Object, e As MouseEventArgs) Handles ultraTree1.MouseUp
 		If e.Button = Windows.Forms.MouseButtons.Left Then
-			Dim e1 As Global.Infragistics.Win.UIElement = ultraTree1.UIElement
-			Dim i1 As Global.Infragistics.Win.UIElement = Nothing
-			If e1 IsNot Nothing Then
-				i1 = e1.ElementFromPoint(e.Location)
+			Dim treeElement As Global.Infragistics.Win.UIElement = ultraTree1.UIElement
+			Dim hitElement As Global.Infragistics.Win.UIElement = Nothing
+			If treeElement IsNot Nothing Then
+				hitElement = treeElement.ElementFromPoint(e.Location)
 			End If
 
 			Dim celluie As Global.Infragistics.Win.UltraWinTree.UltraTreeNodeCellUIElement = Nothing
@@ -201,15 +201,15 @@ Partial Public Class PropertiesGrid
 			' Walks up from the hit element to its cell, keeping the innermost editor button
 			' passed on the way. This tells a Next/Prev click apart from a click elsewhere in the
 			' cell.
-			While i1 IsNot Nothing
+			While hitElement IsNot Nothing
 				If buttonuie Is Nothing Then
-					buttonuie = TryCast(i1, Global.Infragistics.Win.UltraWinEditors.EditorButtonUIElement)
+					buttonuie = TryCast(hitElement, Global.Infragistics.Win.UltraWinEditors.EditorButtonUIElement)
 				End If
-				celluie = TryCast(i1, Global.Infragistics.Win.UltraWinTree.UltraTreeNodeCellUIElement)
+				celluie = TryCast(hitElement, Global.Infragistics.Win.UltraWinTree.UltraTreeNodeCellUIElement)
 				If celluie IsNot Nothing Then
 					Exit While
 				End If
-				i1 = i1.Parent
+				hitElement = hitElement.Parent
 			End While
 
 			If celluie IsNot Nothing Then

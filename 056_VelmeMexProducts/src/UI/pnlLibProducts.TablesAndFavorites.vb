@@ -48,11 +48,11 @@ Namespace UI
 			' The count only decides whether to ask first; an empty category is deleted without
 			' confirmation.
 			Dim tables As Int32 = SelectedLibrary.GetCategoryTables(cat, "Name").Count
-			Dim return1 As MsgBoxResult = MsgBoxResult.Yes
+			Dim result As MsgBoxResult = MsgBoxResult.Yes
 			If tables > 0 Then
-				return1 = MsgBox(Me.L("Msg_CategoryHasTables", New String() {cat.Name, tables.ToString}), MsgBoxStyle.Critical + MsgBoxStyle.YesNo, Me.L("Msg_DeleteManufacturer"))
+				result = MsgBox(Me.L("Msg_CategoryHasTables", New String() {cat.Name, tables.ToString}), MsgBoxStyle.Critical + MsgBoxStyle.YesNo, Me.L("Msg_DeleteManufacturer"))
 			End If
-			If return1 = MsgBoxResult.Yes Then
+			If result = MsgBoxResult.Yes Then
 				Dim changes As New List(Of UndoableChange)
 				changes.Add(UndoableChange.RemoveFromList(cat, ParentCategoryList, Nothing, "", -1))
 
