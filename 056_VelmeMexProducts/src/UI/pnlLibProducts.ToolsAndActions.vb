@@ -65,8 +65,7 @@ Namespace UI
                         If MyTree.SelectedNode.Name.StartsWith("T"c) Then
                             ' A new combined Toolset is created on every read while a table is
                             ' selected. Don't rely on getting the same instance twice.
-                            Dim ToolSetXX As New Toolset(New Toolset() {MyToolset, CType(CurrentSpecificPanel, IHasToolSet).ToolSet})
-                            Return ToolSetXX
+                            Return New Toolset(New Toolset() {MyToolset, CType(CurrentSpecificPanel, IHasToolSet).ToolSet})
                         End If
                     End If
                 End If
