@@ -446,11 +446,11 @@ Partial Public Class PropertiesGrid
 						End If
 					End If
 
-					newValue = CObj(e.CurrentValue)
+					newValue = e.CurrentValue
 					If (Not pdata.EditorType = EditorTypes.Combobox) Then
 						' If no property is found for the path, expectedType stays Nothing and
 						' ChangeType throws, so the change is treated as unparsed and reverted.
-						newValue = Convert.ChangeType(CObj(e.CurrentValue), expectedType)
+						newValue = Convert.ChangeType(e.CurrentValue, expectedType)
 					End If
 
 				Catch ex As Exception
@@ -512,7 +512,7 @@ Partial Public Class PropertiesGrid
 			EndActiveEdit(False)
 		Else
 
-			Dim newValue As Object = CObj(node.Cells("Value").EditorResolved.Value)
+			Dim newValue As Object = node.Cells("Value").EditorResolved.Value
 			Dim result As Boolean = True
 			RaiseEvent ValueValidating(Me, pdata, newValue, result)
 
@@ -536,7 +536,7 @@ Partial Public Class PropertiesGrid
 
 		Dim pdata As PropData = CType(node.Tag, PropData)
 
-		Dim newValue As Object = CObj(node.Cells("Value").EditorResolved.Value)
+		Dim newValue As Object = node.Cells("Value").EditorResolved.Value
 		Dim result As Boolean = True
 		RaiseEvent ValueValidating(Me, pdata, newValue, result)
 
@@ -549,7 +549,7 @@ Partial Public Class PropertiesGrid
 
 	Private Sub ValueUpdatedByTrackBar(sender As Object, e As EventArgs)
 		Dim trackbar As UltraTrackBar = CType(sender, UltraTrackBar)
-		Dim node As UltraTreeNode = CType(DirectCast(sender, Global.Infragistics.Win.UltraWinEditors.UltraTrackBar).Tag, UltraTreeNode)
+		Dim node As UltraTreeNode = CType(trackbar.Tag, UltraTreeNode)
 		node.Cells("Value").EditorResolved.Value = trackbar.Value
 	End Sub
 

@@ -639,13 +639,13 @@ Partial Public Class PropertiesGrid
         ' Tag must be a PropData, or the cast throws. The button is hidden here and shown again in
         ' AfterCellActivate.
         Dim selectedProp As PropData = CType(ultraTree1.ActiveNode.Tag, PropData)
-        If selectedProp.ToolbarButton IsNot Nothing Then CType(selectedProp.ToolbarButton, ToolBase).SharedProps.Visible = False
+        If selectedProp.ToolbarButton IsNot Nothing Then selectedProp.ToolbarButton.SharedProps.Visible = False
     End Sub
 
     Private Sub UltraTree1_AfterCellActivate(sender As Object, e As EventArgs) Handles ultraTree1.AfterCellActivate
         If ultraTree1.ActiveNode.Tag Is Nothing Then Return
         Dim selectedProp As PropData = CType(ultraTree1.ActiveNode.Tag, PropData)
-        If selectedProp.ToolbarButton IsNot Nothing Then CType(selectedProp.ToolbarButton, ToolBase).SharedProps.Visible = True
+        If selectedProp.ToolbarButton IsNot Nothing Then selectedProp.ToolbarButton.SharedProps.Visible = True
     End Sub
 
 End Class
