@@ -86,7 +86,7 @@ Namespace UI
                 _pnlProtectiveDeviceSettingsEditor.BringToFront()
             End If
             _TestCurrent = TestCurrent
-            If ActiveCircuit.Role <> 0 Then
+            If ActiveCircuit.Role <> Circuit.Roles.Feeder Then
                 TabStrip.Tabs.Remove(TabStrip.Tabs("tabOverload"))
                 TabStrip.Tabs.Remove(TabStrip.Tabs("tabShortcircuit"))
                 TabStrip.Tabs.Remove(TabStrip.Tabs("tabIkmin"))
