@@ -101,7 +101,7 @@ Public Class pnlEditSettings
             RaiseEvent DataChanged(cmd, sender)
         End If
     End Sub
-    Private Sub optReportsDate1_CheckedChanged(sender As Object, e As EventArgs) Handles optReportsDateType1.CheckedChanged
+    Private Sub optReportsDateType1_CheckedChanged(sender As Object, e As EventArgs) Handles optReportsDateType1.CheckedChanged
         ' Runs before Changed's own guard, so the date picker's visibility also matches the loaded
         ' value during construction. It is shown only for type 1.
         dtpReportsDate.Visible = optReportsDateType1.Checked
@@ -140,7 +140,7 @@ Public Class pnlEditSettings
             RaiseEvent DataChanged(cmd, Me)
         End If
     End Sub
-    Private Sub ButtonCoverImagePaste_Click(sender As Object, e As EventArgs) Handles ButtonPasteLogoFromClipboard.Click
+    Private Sub ButtonPasteLogoFromClipboard_Click(sender As Object, e As EventArgs) Handles ButtonPasteLogoFromClipboard.Click
         Dim img As Image = VelmeMex.WindowsForms.Util.ClipboardGetImage()
         If img IsNot Nothing Then
             img = Imaging.Utils.Resize(img, 600, 600, True)
@@ -154,7 +154,7 @@ Public Class pnlEditSettings
             MessageBox.Show(_Controls.GetString("MessageNoImageInClipboard"), _Controls.GetString("CaptionCopyImageFromClipboard"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
     End Sub
-    Private Sub btnRemoveCoverImage_Click(sender As Object, e As EventArgs) Handles ButtonClearLogo.Click
+    Private Sub ButtonClearLogo_Click(sender As Object, e As EventArgs) Handles ButtonClearLogo.Click
         Dim cmd As Command
         cmd = New Command(New VelmeMex.Undo.UndoableChange(_Settings, "Logo", Nothing, _Settings.Logo, Nothing, ""), "", Nothing, Nothing)
         cmd.Execute(False)
@@ -224,7 +224,7 @@ Public Class pnlEditSettings
             MessageBox.Show("Unknown error: " & msg, "Unknown error.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
-    Private Sub btnExportImage_Click(sender As Object, e As EventArgs) Handles ButtonSaveLogoAs.Click
+    Private Sub ButtonSaveLogoAs_Click(sender As Object, e As EventArgs) Handles ButtonSaveLogoAs.Click
         Using wtr As SaveFileDialog = New SaveFileDialog()
         Dim img As Image = Nothing
         Dim opt As Boolean = True

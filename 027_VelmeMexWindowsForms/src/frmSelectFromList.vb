@@ -361,14 +361,14 @@ Public Class frmSelectFromList
 
     End Class
 
-    Private Sub TreeView1_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles Tree.NodeMouseClick
+    Private Sub Tree_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles Tree.NodeMouseClick
         Dim newSelected As TreeNode = e.Node
         ' TreeView does not select a node on right-click or on a checkbox click by itself; this
         ' makes any click update the selection and the preview.
         Tree.SelectedNode = newSelected
     End Sub
 
-    Private Sub TreeView1_DoubleClick(sender As Object, e As EventArgs) Handles Tree.DoubleClick
+    Private Sub Tree_DoubleClick(sender As Object, e As EventArgs) Handles Tree.DoubleClick
         ' Double-click confirms only in single-select mode, where the clicked node is the answer;
         ' btnOK carries DialogResult.OK, which closes the dialog.
         If MultiSelect = False AndAlso Tree.SelectedNode IsNot Nothing Then

@@ -633,7 +633,7 @@ Public MustInherit Class frmRefLibraries
 #Region "Undo/Redo"
 
     'Undo/Redo done
-    Private Sub _undoControllerN_StateChanged(ByVal CanUndo As Boolean, ByVal CanRedo As Boolean) Handles _undoController.StateChanged
+    Private Sub _undoController_StateChanged(ByVal CanUndo As Boolean, ByVal CanRedo As Boolean) Handles _undoController.StateChanged
         ' Every undo or redo state change marks the library changed.
         Dirty = True
 

@@ -582,13 +582,13 @@ Public MustInherit Class pnlStartPage
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub GridNews_DoubleClickRow(sender As Object, e As WinGrid.DoubleClickRowEventArgs) Handles GridHistory.DoubleClickRow
+    Private Sub GridHistory_DoubleClickRow(sender As Object, e As WinGrid.DoubleClickRowEventArgs) Handles GridHistory.DoubleClickRow
         If GridHistory.ActiveRow Is Nothing Then Exit Sub
         Dim url = GridHistory.ActiveRow.Cells("URL").Value.ToString
         Process.Start(url)
     End Sub
 
-    Private Sub GridNews_InitializeLayout(sender As Object, e As WinGrid.InitializeLayoutEventArgs) Handles GridHistory.InitializeLayout
+    Private Sub GridHistory_InitializeLayout(sender As Object, e As WinGrid.InitializeLayoutEventArgs) Handles GridHistory.InitializeLayout
         StyleGrid(GridHistory)
         Dim band = e.Layout.Bands(0)
         ' Until the history source supplies an ID column, only the styling is applied and the
@@ -685,7 +685,7 @@ Public MustInherit Class pnlStartPage
         Process.Start(url)
     End Sub
 
-    Private Sub GridNews_InitializeRow(sender As Object, e As WinGrid.InitializeRowEventArgs) Handles GridHistory.InitializeRow
+    Private Sub GridHistory_InitializeRow(sender As Object, e As WinGrid.InitializeRowEventArgs) Handles GridHistory.InitializeRow
         ' Rows get a fixed height of 50, the same height whether or not a Description column
         ' exists.
         e.Row.Height = 50

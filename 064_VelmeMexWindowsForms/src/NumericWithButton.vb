@@ -57,7 +57,7 @@ Public Class NumericWithButton
         _PreventValueChangedEvent = False
     End Sub
 
-    Private Sub NumericUpDown1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NumericUpDown.KeyDown
+    Private Sub NumericUpDown_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NumericUpDown.KeyDown
         ' Return is excluded so the change Enter commits is still reported.
         If e.KeyCode <> Keys.Return Then _lKeyChange = True
     End Sub

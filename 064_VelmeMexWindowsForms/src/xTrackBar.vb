@@ -290,7 +290,7 @@ Public Class XTrackBar
     ''' _Increment in the direction of movement. For example, 320 with increment 5 becomes 325.
     ''' Every source, dragging included, is then clamped to the range.
     ''' </summary>
-    Private Sub utbScale_ValueObjectChanging(sender As Object, e As Global.Infragistics.Win.UltraWinEditors.TrackBarValueChangingEventArgs) Handles _TrackBar.ValueObjectChanging
+    Private Sub _TrackBar_ValueObjectChanging(sender As Object, e As Global.Infragistics.Win.UltraWinEditors.TrackBarValueChangingEventArgs) Handles _TrackBar.ValueObjectChanging
         Select Case e.Source
             Case Global.Infragistics.Win.UltraWinEditors.TrackBarActionSource.ScrollActionLargeDecrement,
                  Global.Infragistics.Win.UltraWinEditors.TrackBarActionSource.ScrollActionSmallDecrement,

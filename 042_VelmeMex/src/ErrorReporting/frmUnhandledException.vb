@@ -58,7 +58,7 @@ Public Class frmUnhandledException
     ''' On a modal form, setting a result other than None ends ShowDialog, so no Close call is
     ''' needed.
     ''' </summary>
-    Private Sub btnYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSend.Click
+    Private Sub ButtonSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSend.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.Yes
     End Sub
 
@@ -66,11 +66,11 @@ Public Class frmUnhandledException
     ''' The designer gives this button Cancel and makes it the CancelButton; this handler runs
     ''' afterwards, so Escape returns No as well.
     ''' </summary>
-    Private Sub btnNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonDoNotSend.Click
+    Private Sub ButtonDoNotSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonDoNotSend.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.No
     End Sub
 
-    Private Sub LinkDetails_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelDetails.LinkClicked
+    Private Sub LinkLabelDetails_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelDetails.LinkClicked
         Using frm As New frmErrorInfo(_tex, _Language)
 
             frm.ShowDialog()

@@ -860,7 +860,7 @@ Public Class frmWizardCreatePanel
         Call UpdateControls()
 
     End Sub
-    Private Sub OptUnit_onePhases_Click(sender As Object, e As EventArgs) Handles OptUnit_OnePhase.Click
+    Private Sub OptUnit_OnePhase_Click(sender As Object, e As EventArgs) Handles OptUnit_OnePhase.Click
         Group3PhasePinakasNumberOfSubbusbars.Visible = False
         Group1PhasePinakasNumberOfSubbusbars.Visible = True
         Call UpdateControls()

@@ -355,7 +355,7 @@ Public Class pnlAbsorbedPower
     Public Event GenericEvent As IRaisesGenericEvent.GenericEventEventHandler Implements IRaisesGenericEvent.GenericEvent
 
 
-    Private Sub GridLoddKinds_AfterRowActivate(sender As Object, e As EventArgs) Handles GridLoadKinds.AfterRowActivate
+    Private Sub GridLoadKinds_AfterRowActivate(sender As Object, e As EventArgs) Handles GridLoadKinds.AfterRowActivate
         ' The active row must be bound to a LoadCriticality, or the cast fails.
         Dim MyCriticality = CType(CType(sender, UltraGrid).ActiveRow.ListObject, LoadCriticality)
         GridCircuitsPerKind.Text = $"{MyCriticality.CriticalityName} , {MyCriticality.Name}"

@@ -377,7 +377,7 @@ Partial Public Class pnlCircuits
 
 #Region "GridBig"
 
-    Private Sub GridBig_InitializeGroupByRow(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeGroupByRowEventArgs) Handles GridCircuits.InitializeGroupByRow
+    Private Sub GridCircuits_InitializeGroupByRow(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeGroupByRowEventArgs) Handles GridCircuits.InitializeGroupByRow
         ' With CheckOnExpand, the expansion indicator is shown until the row is expanded, then
         ' depends on whether it has children.
         e.Row.ExpansionIndicator = Infragistics.Win.UltraWinGrid.ShowExpansionIndicator.CheckOnExpand

@@ -262,12 +262,12 @@ Public Class pnlElectricalLoadKinds
         RaiseEvent DataChanged(cmd, sender)
     End Sub
 
-    Private Sub GridFortiaKinds_AfterRowActivate(sender As Object, e As System.EventArgs) Handles GridLoadGroups.AfterRowActivate
+    Private Sub GridLoadGroups_AfterRowActivate(sender As Object, e As System.EventArgs) Handles GridLoadGroups.AfterRowActivate
         '====================================================================
         EnableDisableTools()
     End Sub
 
-    Private Sub GridFortiaKinds_InitializeRow(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles GridLoadGroups.InitializeRow
+    Private Sub GridLoadGroups_InitializeRow(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles GridLoadGroups.InitializeRow
         '====================================================================
         Dim kind As LoadCriticality = CType(e.Row.ListObject, LoadCriticality)
 
@@ -275,13 +275,13 @@ Public Class pnlElectricalLoadKinds
         e.Row.Activation = Infragistics.Win.UltraWinGrid.Activation.AllowEdit
     End Sub
 
-    Private Sub GridFortiaKinds_AfterRowInsert(sender As Object, e As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles GridLoadGroups.AfterRowInsert
+    Private Sub GridLoadGroups_AfterRowInsert(sender As Object, e As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles GridLoadGroups.AfterRowInsert
         '====================================================================
         e.Row.Cells("CriticalityName").Value = LoadCriticality.LoadCriticalities.Normal_Loads
     End Sub
 
 
-    Private Sub GridFortiaKinds_BeforeCellActivate(sender As Object, e As Infragistics.Win.UltraWinGrid.CancelableCellEventArgs) Handles GridLoadGroups.BeforeCellActivate
+    Private Sub GridLoadGroups_BeforeCellActivate(sender As Object, e As Infragistics.Win.UltraWinGrid.CancelableCellEventArgs) Handles GridLoadGroups.BeforeCellActivate
         '====================================================================
     End Sub
 

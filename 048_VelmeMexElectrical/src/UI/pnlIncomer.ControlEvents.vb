@@ -450,7 +450,7 @@ Partial Public Class pnlIncomer
 
     End Sub
 
-    Private Sub UltraTabControlSecInc_SelectedTabChanged(sender As Object, e As Infragistics.Win.UltraWinTabControl.SelectedTabChangedEventArgs) Handles UltraTabControlBottom.SelectedTabChanged
+    Private Sub UltraTabControlBottom_SelectedTabChanged(sender As Object, e As Infragistics.Win.UltraWinTabControl.SelectedTabChangedEventArgs) Handles UltraTabControlBottom.SelectedTabChanged
 
         ' The mini drawing tab is titled for the main or the extra incomer to match the selected
         ' bottom tab.

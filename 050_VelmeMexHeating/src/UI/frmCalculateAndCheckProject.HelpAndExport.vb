@@ -92,7 +92,7 @@ Partial Public Class frmCalculateAndCheckProject
 
     End Sub
 
-    Private Sub ButtonExcel_Click(sender As Object, e As EventArgs) Handles btnExportToExcel.Click
+    Private Sub btnExportToExcel_Click(sender As Object, e As EventArgs) Handles btnExportToExcel.Click
 
         ' An empty result means the folder dialog was cancelled, so nothing is exported.
         Dim f = Dialogs.SelectFolder(_Controls.GetString("LabelExportFolder"), _Project.PriorityExportFolder)

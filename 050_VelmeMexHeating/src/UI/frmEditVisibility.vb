@@ -38,7 +38,7 @@ Public Class frmEditVisibility
     _ChangeByCode = False
   End Sub
 
-  Private Sub TreeView_AfterCheck(sender As Object, e As Infragistics.Win.UltraWinTree.NodeEventArgs) Handles Tree.AfterCheck
+  Private Sub Tree_AfterCheck(sender As Object, e As Infragistics.Win.UltraWinTree.NodeEventArgs) Handles Tree.AfterCheck
     ' Skips the AfterCheck events raised by the assignments below.
     If _ChangeByCode Then Exit Sub
     _ChangeByCode = True

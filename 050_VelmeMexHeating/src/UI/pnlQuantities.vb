@@ -275,7 +275,7 @@ Namespace UI
 
 #End Region
 
-    Private Sub GridCircuits_InitializeRow(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles GridLOM.InitializeRow
+    Private Sub GridLOM_InitializeRow(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles GridLOM.InitializeRow
 
       ' A fixed height is applied to every row as it is initialised, leaving room for the Picture
       ' column's image.

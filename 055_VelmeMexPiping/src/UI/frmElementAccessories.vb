@@ -690,7 +690,7 @@ Public Class frmElementAccessories
 				ValList.ValueListItems.Add(Sizing.ByUser, "ByUser")
 			End If
 
-			' Left empty here; gridInlet_BeforeCellListDropDown fills it per row.
+			' Left empty here; GridAccessories_BeforeCellListDropDown fills it per row.
 			If Not layout.ValueLists.Exists("Models") Then
 				ValList = .ValueLists.Add("Models")
 			End If
@@ -752,7 +752,7 @@ Public Class frmElementAccessories
 
 	End Sub
 
-	Private Sub _Grids_ChangedData(sender As XControl, cmd As VelmeMex.Undo.Command) Handles _xGrid.ChangedData
+	Private Sub _xGrid_ChangedData(sender As XControl, cmd As VelmeMex.Undo.Command) Handles _xGrid.ChangedData
 		Dim pc As ModelConnection = Nothing
 		If ActiveLink IsNot Nothing AndAlso ActiveLink.Pipe IsNot Nothing Then
 			pc = ActiveLink.Pipe.PipeRoute.Model.Port1
@@ -782,7 +782,7 @@ Public Class frmElementAccessories
 		End If
 	End Sub
 
-	Private Sub _Grids_AfterRowActivate() Handles GridAccessories.AfterRowActivate
+	Private Sub GridAccessories_AfterRowActivate() Handles GridAccessories.AfterRowActivate
 		UpdateDrawing()
 		EnableDisableControls()
 	End Sub
@@ -792,7 +792,7 @@ Public Class frmElementAccessories
 	''' The "Models" value list is shared by all rows, so it is refilled from this row's table
 	''' before each drop-down. With Auto sizing the drop-down is cancelled.
 	''' </summary>
-	Private Sub gridInlet_BeforeCellListDropDown(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CancelableCellEventArgs) Handles GridAccessories.BeforeCellListDropDown
+	Private Sub GridAccessories_BeforeCellListDropDown(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CancelableCellEventArgs) Handles GridAccessories.BeforeCellListDropDown
 		If (e.Cell.Column.Key = "Model") Then
 			Dim pat = CType(e.Cell.Row.ListObject, PipeAccessory)
 			If pat.DetailSizing = Sizing.Auto Then

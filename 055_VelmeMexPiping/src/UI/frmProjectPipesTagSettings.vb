@@ -163,7 +163,7 @@ Public Class frmProjectPipesTagSettings
         Dim msgGR As String = $"Οι ετικέτες υπολογίστηκαν{vbNewLine}Κλικ στο κουμπί 'Εφαρμογή' για να δείτε τις ετικέτες"
         MsgBox(SimpleLocalization.L(msgEN, msgGR), MsgBoxStyle.Information, cap)
     End Sub
-    Private Sub ButtonHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Help_Button.Click
+    Private Sub Help_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Help_Button.Click
         Dim link = "https://www.help.example/el/support/help/heatingdesign/project/buildingmodel/project_pipes_tag_settings"
         System.Diagnostics.Process.Start(link)
     End Sub

@@ -239,7 +239,7 @@ Public Class frmSelectLibProducts
     UpdateControls()
   End Sub
 
-  Private Sub btnAddToFavorites_Click(sender As Object, e As EventArgs) Handles buttonAddToFavorites.Click
+  Private Sub buttonAddToFavorites_Click(sender As Object, e As EventArgs) Handles buttonAddToFavorites.Click
     _pnlLibProducts.Action("AddToFavorites", Nothing)
     ' Saves at once, and UpdateControls then disables the button for the table just added.
     _pnlLibProducts.SaveChanges()

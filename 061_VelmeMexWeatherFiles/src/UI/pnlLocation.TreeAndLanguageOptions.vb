@@ -148,11 +148,11 @@ Partial Public Class pnlLocation
 
   End Sub
 
-  Private Sub DBGridExternalAir_ChangedData(sender As XControl, cmd As Command) Handles _xGridWeather.ChangedData
+  Private Sub _xGridWeather_ChangedData(sender As XControl, cmd As Command) Handles _xGridWeather.ChangedData
     RaiseEvent DataChanged(cmd, sender)
   End Sub
 
-  Private Sub DBGridMeanRadiationPerMonth_ChangedData(sender As XControl, cmd As Command) Handles _xGridRadiation.ChangedData
+  Private Sub _xGridRadiation_ChangedData(sender As XControl, cmd As Command) Handles _xGridRadiation.ChangedData
     RaiseEvent DataChanged(cmd, sender)
   End Sub
 

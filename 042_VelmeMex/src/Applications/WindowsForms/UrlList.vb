@@ -239,7 +239,7 @@ Public Class UrlList
         End Select
     End Sub
 
-    Private Sub xUrls_ChangedData(sender As Object, cmd As Command) Handles _xUrls.ChangedData
+    Private Sub _xUrls_ChangedData(sender As Object, cmd As Command) Handles _xUrls.ChangedData
         RaiseEvent ChangedData(Me, cmd)
     End Sub
 
@@ -254,14 +254,14 @@ Public Class UrlList
         End Using
     End Sub
 
-    Private Sub GridCircuits_SelectionDrag(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles GridUrls.SelectionDrag
+    Private Sub GridUrls_SelectionDrag(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles GridUrls.SelectionDrag
         Dim Selected As List(Of UltraGridRow) = Grids.GetSelectedGridRows(GridUrls)
         ' The drag data is a List(Of UltraGridRow), and DragDrop reads back exactly that type.
         ' Change both together.
         GridUrls.DoDragDrop(Selected, DragDropEffects.Move)
     End Sub
 
-    Private Sub GridCircuits_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles GridUrls.DragOver
+    Private Sub GridUrls_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles GridUrls.DragOver
         e.Effect = DragDropEffects.Move
         Dim Grid As UltraGrid = TryCast(sender, UltraGrid)
         Dim p As Point = Grid.PointToClient(New Point(e.X, e.Y))
@@ -277,7 +277,7 @@ Public Class UrlList
     ''' Reordering is sent as one Command: every dragged item is removed first, then all are
     ''' inserted again from the target position onward, so a single undo restores the old order.
     ''' </summary>
-    Private Sub GridCircuits_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles GridUrls.DragDrop
+    Private Sub GridUrls_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles GridUrls.DragDrop
         Dim pt As Point = GridUrls.PointToClient(New Point(e.X, e.Y))
         Dim element As Infragistics.Win.UIElement = GridUrls.DisplayLayout.UIElement.ElementFromPoint(pt)
         ' Dropping on a header or on empty space gives no row context, and then nothing changes.

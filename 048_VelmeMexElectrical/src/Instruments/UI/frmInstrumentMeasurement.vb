@@ -219,7 +219,7 @@ Public Class frmInstrumentMeasurement
 
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckShowExtraData.CheckedChanged
+    Private Sub CheckShowExtraData_CheckedChanged(sender As Object, e As EventArgs) Handles CheckShowExtraData.CheckedChanged
         ' This calls the layout handler directly, so the column rules rerun without rebinding the
         ' grid.
         GridMeasurements_InitializeLayout(GridMeasurements, New Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs(Me.GridMeasurements.DisplayLayout))

@@ -601,7 +601,7 @@ Partial Public Class pnlLibElectricians
         _Controls.Update("")
     End Sub
 
-    Private Sub cmEngineers_Opening(sender As Object, e As CancelEventArgs) Handles cmnuMyTree.Opening
+    Private Sub cmnuMyTree_Opening(sender As Object, e As CancelEventArgs) Handles cmnuMyTree.Opening
         EnableDisableTools()
     End Sub
 

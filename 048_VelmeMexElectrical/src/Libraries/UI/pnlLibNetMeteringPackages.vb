@@ -437,7 +437,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
             RaiseEvent DataChanged(rootcmd, Me)
 
             ' The caption shows the rated power with two decimals, e.g. 3.3 becomes "P = 3.30
-            ' kWp". XPGPackage_ChangedData uses the same format when it refreshes the caption.
+            ' kWp". _XPGPackage_ChangedData uses the same format when it refreshes the caption.
             Dim node = ParentNode.Nodes.Add(key:=NewPackage.guid.ToString, text:=$"P = {NewPackage.RatedPower:N2} kWp", imageKey:="Package", selectedImageKey:="Package")
             node.Tag = NewPackage
             MyTree.SelectedNode = node
@@ -540,7 +540,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         _XPGPackage.Source = source
     End Sub
 
-    Private Sub XPGPackage_ChangedData(sender As XControl, cmd As Command, PropertyItem As PropData, BoundObject As Object) Handles _XPGPackage.ChangedData
+    Private Sub _XPGPackage_ChangedData(sender As XControl, cmd As Command, PropertyItem As PropData, BoundObject As Object) Handles _XPGPackage.ChangedData
 
         'Ενημέρωση της Ταινίας εργαλείων εάν άλλαξε η διαμόρφωση
         RaiseEvent UpdateVisualisedToolset(ToolSet.Ribbon, False)
@@ -561,7 +561,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         RaiseEvent DataChanged(cmd, sender)
     End Sub
 
-    Private Sub XPropertyGrid_PropertyButtonClicked(sender As XPropertyGrid, Propdata As PropData) Handles _XPGPackage.PropertyButtonClicked
+    Private Sub _XPGPackage_PropertyButtonClicked(sender As XPropertyGrid, Propdata As PropData) Handles _XPGPackage.PropertyButtonClicked
 
         Dim cmds As List(Of UndoableChange) = New List(Of UndoableChange)
 

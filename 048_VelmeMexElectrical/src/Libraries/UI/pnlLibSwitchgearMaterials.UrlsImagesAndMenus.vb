@@ -143,7 +143,7 @@ Partial Public Class pnlLibSwitchgearMaterials
         RaiseEvent DataChanged(cmd, Me)
     End Sub
 
-    Private Sub cmnuFavorites_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmnuGridFavorites.Opening
+    Private Sub cmnuGridFavorites_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmnuGridFavorites.Opening
         Dim item As Infragistics.Win.UIElement
         ' The menu opens only when the cursor is over a grid cell; the type check is exact.
         item = DBGridFavorites.DisplayLayout.UIElement.ElementFromPoint(DBGridFavorites.PointToClient(Cursor.Position))

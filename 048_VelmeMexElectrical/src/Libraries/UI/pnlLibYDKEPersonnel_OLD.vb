@@ -410,7 +410,7 @@ Public Class pnlLibYDKEPersonnel_OLD
     ''' <summary>
     ''' Deleting rows can change or clear the active row, so the tool states are refreshed.
     ''' </summary>
-    Private Sub GridMaterials_AfterRowsDeleted(sender As Object, e As EventArgs) Handles GridPersonnel.AfterRowsDeleted
+    Private Sub GridPersonnel_AfterRowsDeleted(sender As Object, e As EventArgs) Handles GridPersonnel.AfterRowsDeleted
         EnableDisableTools()
     End Sub
 

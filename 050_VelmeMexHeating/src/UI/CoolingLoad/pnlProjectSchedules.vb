@@ -99,7 +99,7 @@ Public Class pnlProjectSchedules : Inherits UserControl : Implements IHasToolSet
         End Get
     End Property
 
-    Private Sub UltraGrid_AfterRowActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridSchedules.AfterRowActivate
+    Private Sub GridSchedules_AfterRowActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridSchedules.AfterRowActivate
         UpdateChart()
     End Sub
 

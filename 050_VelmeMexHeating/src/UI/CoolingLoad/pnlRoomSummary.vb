@@ -111,7 +111,7 @@ Namespace UI.CoolingLoad
       groupSensibleSpaceLoad.Visible = True
     End Sub
 
-    Private Sub btnShowRLHCalculatedValues_Click(sender As Object, e As EventArgs) Handles btnShowRLHcalc.Click
+    Private Sub btnShowRLHcalc_Click(sender As Object, e As EventArgs) Handles btnShowRLHcalc.Click
       groupLatentSpaceLoad.Visible = True
     End Sub
   End Class

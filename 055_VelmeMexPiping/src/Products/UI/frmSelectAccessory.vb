@@ -336,7 +336,7 @@ Partial Public Class frmSelectAccessory
     _pnlAccessoriesData.AcceptablePort3Size = Me.AcceptablePort3Size
   End Sub
   Dim _lCheckByCode As Boolean
-  Private Sub TreeView_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles MyTree.AfterCheck
+  Private Sub MyTree_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles MyTree.AfterCheck
     ' Setting Checked on each child raises AfterCheck again. The flag makes those nested calls
     ' return at once instead of cascading.
     If _lCheckByCode Then Return

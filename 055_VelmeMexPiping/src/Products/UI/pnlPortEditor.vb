@@ -350,7 +350,7 @@ Public Class pnlPortEditor
         RaiseEvent DataChanged(cmd, sender)
     End Sub
 
-    Private Sub _xGrid_ChangedData(sender As XControl, cmd As Command) Handles _xGridPorts.ChangedData
+    Private Sub _xGridPorts_ChangedData(sender As XControl, cmd As Command) Handles _xGridPorts.ChangedData
         ' Grid edits are forwarded the same way, as undoable commands from the grid wrapper.
         RaiseEvent DataChanged(cmd, sender)
     End Sub

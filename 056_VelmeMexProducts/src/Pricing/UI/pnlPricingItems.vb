@@ -251,7 +251,7 @@ Public Class pnlPricingItems
         RaiseEvent GenericEvent(sender, name, arg)
     End Sub
 
-    Private Sub GridLOM_InitializeRow(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles GridItems.InitializeRow
+    Private Sub GridItems_InitializeRow(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles GridItems.InitializeRow
         ' A 64-pixel row leaves room for the picture and the multi-line description.
         e.Row.Height = 64
     End Sub

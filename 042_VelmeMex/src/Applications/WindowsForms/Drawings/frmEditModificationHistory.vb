@@ -101,13 +101,13 @@ Public Class frmEditModificationHistory
     Private Sub ButtonNew_Click(sender As Object, e As EventArgs) Handles ButtonNew.Click
         AddNew()
     End Sub
-    Private Sub NewToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuNew.Click
+    Private Sub cmnuNew_Click(sender As Object, e As EventArgs) Handles cmnuNew.Click
         AddNew()
     End Sub
     Private Sub ButtonDelete_Click(sender As Object, e As EventArgs) Handles ButtonDelete.Click
         Delete()
     End Sub
-    Private Sub DeleteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuDelete.Click
+    Private Sub cmnuDelete_Click(sender As Object, e As EventArgs) Handles cmnuDelete.Click
         Delete()
     End Sub
 
