@@ -47,25 +47,25 @@ Namespace Tools
                 Dim tmp2 As Double
                 tmp1 = CurrentPoint.GetProjection(el.LeftLine, False)
                 If Not tmp1 Is Nothing Then
-                    If CType(tmp1, Point).Distance2D(CurrentPoint) < offset Then
-                        tmp2 = CType(tmp1, Point).Distance2D(CurrentPoint)
+                    If tmp1.Distance2D(CurrentPoint) < offset Then
+                        tmp2 = tmp1.Distance2D(CurrentPoint)
                         ' The strict comparison keeps the first of equally close candidates, so
                         ' ties go to left before right before mid, and to the earlier wall.
-                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = CType(tmp1, Point).X : ReturnPoint.Y = CType(tmp1, Point).Y : ReturnPoint.OnWallLine = "left" : ReturnPoint.TopMostElement = el
+                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = tmp1.X : ReturnPoint.Y = tmp1.Y : ReturnPoint.OnWallLine = "left" : ReturnPoint.TopMostElement = el
                     End If
                 End If
                 tmp1 = CurrentPoint.GetProjection(el.RightLine, False)
                 If Not tmp1 Is Nothing Then
-                    If CType(tmp1, Point).Distance2D(CurrentPoint) < offset Then
-                        tmp2 = CType(tmp1, Point).Distance2D(CurrentPoint)
-                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = CType(tmp1, Point).X : ReturnPoint.Y = CType(tmp1, Point).Y : ReturnPoint.OnWallLine = "right" : ReturnPoint.TopMostElement = el
+                    If tmp1.Distance2D(CurrentPoint) < offset Then
+                        tmp2 = tmp1.Distance2D(CurrentPoint)
+                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = tmp1.X : ReturnPoint.Y = tmp1.Y : ReturnPoint.OnWallLine = "right" : ReturnPoint.TopMostElement = el
                     End If
                 End If
                 tmp1 = CurrentPoint.GetProjection(el.MiddleLine, False)
                 If Not tmp1 Is Nothing Then
-                    If CType(tmp1, Point).Distance2D(CurrentPoint) < offset Then
-                        tmp2 = CType(tmp1, Point).Distance2D(CurrentPoint)
-                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = CType(tmp1, Point).X : ReturnPoint.Y = CType(tmp1, Point).Y : ReturnPoint.OnWallLine = "mid" : ReturnPoint.TopMostElement = el
+                    If tmp1.Distance2D(CurrentPoint) < offset Then
+                        tmp2 = tmp1.Distance2D(CurrentPoint)
+                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = tmp1.X : ReturnPoint.Y = tmp1.Y : ReturnPoint.OnWallLine = "mid" : ReturnPoint.TopMostElement = el
                     End If
                 End If
             Next
@@ -90,9 +90,9 @@ Namespace Tools
                 Dim tmp As Point
                 tmp = CurrentPoint.GetProjection(el.LeftLine, False)
                 If Not tmp Is Nothing Then
-                    If CType(tmp, Point).Distance2D(CurrentPoint) < offset Then
-                        CurrentPoint.X = CType(tmp, Point).X
-                        CurrentPoint.Y = CType(tmp, Point).Y
+                    If tmp.Distance2D(CurrentPoint) < offset Then
+                        CurrentPoint.X = tmp.X
+                        CurrentPoint.Y = tmp.Y
                         CurrentPoint.OnWallLine = "left"
                         CurrentPoint.TopMostElement = el
                         Return True
@@ -100,9 +100,9 @@ Namespace Tools
                 End If
                 tmp = CurrentPoint.GetProjection(el.RightLine, False)
                 If Not tmp Is Nothing Then
-                    If CType(tmp, Point).Distance2D(CurrentPoint) < offset Then
-                        CurrentPoint.X = CType(tmp, Point).X
-                        CurrentPoint.Y = CType(tmp, Point).Y
+                    If tmp.Distance2D(CurrentPoint) < offset Then
+                        CurrentPoint.X = tmp.X
+                        CurrentPoint.Y = tmp.Y
                         CurrentPoint.OnWallLine = "right"
                         CurrentPoint.TopMostElement = el
                         Return True
@@ -110,9 +110,9 @@ Namespace Tools
                 End If
                 tmp = CurrentPoint.GetProjection(el.MiddleLine, False)
                 If Not tmp Is Nothing Then
-                    If CType(tmp, Point).Distance2D(CurrentPoint) < offset Then
-                        CurrentPoint.X = CType(tmp, Point).X
-                        CurrentPoint.Y = CType(tmp, Point).Y
+                    If tmp.Distance2D(CurrentPoint) < offset Then
+                        CurrentPoint.X = tmp.X
+                        CurrentPoint.Y = tmp.Y
                         CurrentPoint.OnWallLine = "mid"
                         CurrentPoint.TopMostElement = el
                         Return True
