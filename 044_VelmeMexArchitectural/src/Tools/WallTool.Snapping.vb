@@ -43,29 +43,29 @@ Namespace Tools
             Dim distance = 99999.0
             CurrentPoint.OnWallLine = ""
             For Each el In Building.GetWalls(Building.ActiveFloor)
-                Dim tmp1 As Point
-                Dim tmp2 As Double
-                tmp1 = CurrentPoint.GetProjection(el.LeftLine, False)
-                If Not tmp1 Is Nothing Then
-                    If tmp1.Distance2D(CurrentPoint) < offset Then
-                        tmp2 = tmp1.Distance2D(CurrentPoint)
+                Dim projection As Point
+                Dim projectionDistance As Double
+                projection = CurrentPoint.GetProjection(el.LeftLine, False)
+                If Not projection Is Nothing Then
+                    If projection.Distance2D(CurrentPoint) < offset Then
+                        projectionDistance = projection.Distance2D(CurrentPoint)
                         ' The strict comparison keeps the first of equally close candidates, so
                         ' ties go to left before right before mid, and to the earlier wall.
-                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = tmp1.X : ReturnPoint.Y = tmp1.Y : ReturnPoint.OnWallLine = "left" : ReturnPoint.TopMostElement = el
+                        If distance > projectionDistance Then distance = projectionDistance : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = projection.X : ReturnPoint.Y = projection.Y : ReturnPoint.OnWallLine = "left" : ReturnPoint.TopMostElement = el
                     End If
                 End If
-                tmp1 = CurrentPoint.GetProjection(el.RightLine, False)
-                If Not tmp1 Is Nothing Then
-                    If tmp1.Distance2D(CurrentPoint) < offset Then
-                        tmp2 = tmp1.Distance2D(CurrentPoint)
-                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = tmp1.X : ReturnPoint.Y = tmp1.Y : ReturnPoint.OnWallLine = "right" : ReturnPoint.TopMostElement = el
+                projection = CurrentPoint.GetProjection(el.RightLine, False)
+                If Not projection Is Nothing Then
+                    If projection.Distance2D(CurrentPoint) < offset Then
+                        projectionDistance = projection.Distance2D(CurrentPoint)
+                        If distance > projectionDistance Then distance = projectionDistance : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = projection.X : ReturnPoint.Y = projection.Y : ReturnPoint.OnWallLine = "right" : ReturnPoint.TopMostElement = el
                     End If
                 End If
-                tmp1 = CurrentPoint.GetProjection(el.MiddleLine, False)
-                If Not tmp1 Is Nothing Then
-                    If tmp1.Distance2D(CurrentPoint) < offset Then
-                        tmp2 = tmp1.Distance2D(CurrentPoint)
-                        If distance > tmp2 Then distance = tmp2 : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = tmp1.X : ReturnPoint.Y = tmp1.Y : ReturnPoint.OnWallLine = "mid" : ReturnPoint.TopMostElement = el
+                projection = CurrentPoint.GetProjection(el.MiddleLine, False)
+                If Not projection Is Nothing Then
+                    If projection.Distance2D(CurrentPoint) < offset Then
+                        projectionDistance = projection.Distance2D(CurrentPoint)
+                        If distance > projectionDistance Then distance = projectionDistance : ReturnPoint = New aPoint(CurrentPoint) : ReturnPoint.X = projection.X : ReturnPoint.Y = projection.Y : ReturnPoint.OnWallLine = "mid" : ReturnPoint.TopMostElement = el
                     End If
                 End If
             Next
@@ -87,32 +87,32 @@ Namespace Tools
         Public Shared Function TestContactWithOtherWalls_OLD(ByVal CurrentPoint As aPoint, Building As Building, offset As Double) As Boolean
             CurrentPoint.OnWallLine = ""
             For Each el In Building.GetWalls(Building.ActiveFloor)
-                Dim tmp As Point
-                tmp = CurrentPoint.GetProjection(el.LeftLine, False)
-                If Not tmp Is Nothing Then
-                    If tmp.Distance2D(CurrentPoint) < offset Then
-                        CurrentPoint.X = tmp.X
-                        CurrentPoint.Y = tmp.Y
+                Dim projection As Point
+                projection = CurrentPoint.GetProjection(el.LeftLine, False)
+                If Not projection Is Nothing Then
+                    If projection.Distance2D(CurrentPoint) < offset Then
+                        CurrentPoint.X = projection.X
+                        CurrentPoint.Y = projection.Y
                         CurrentPoint.OnWallLine = "left"
                         CurrentPoint.TopMostElement = el
                         Return True
                     End If
                 End If
-                tmp = CurrentPoint.GetProjection(el.RightLine, False)
-                If Not tmp Is Nothing Then
-                    If tmp.Distance2D(CurrentPoint) < offset Then
-                        CurrentPoint.X = tmp.X
-                        CurrentPoint.Y = tmp.Y
+                projection = CurrentPoint.GetProjection(el.RightLine, False)
+                If Not projection Is Nothing Then
+                    If projection.Distance2D(CurrentPoint) < offset Then
+                        CurrentPoint.X = projection.X
+                        CurrentPoint.Y = projection.Y
                         CurrentPoint.OnWallLine = "right"
                         CurrentPoint.TopMostElement = el
                         Return True
                     End If
                 End If
-                tmp = CurrentPoint.GetProjection(el.MiddleLine, False)
-                If Not tmp Is Nothing Then
-                    If tmp.Distance2D(CurrentPoint) < offset Then
-                        CurrentPoint.X = tmp.X
-                        CurrentPoint.Y = tmp.Y
+                projection = CurrentPoint.GetProjection(el.MiddleLine, False)
+                If Not projection Is Nothing Then
+                    If projection.Distance2D(CurrentPoint) < offset Then
+                        CurrentPoint.X = projection.X
+                        CurrentPoint.Y = projection.Y
                         CurrentPoint.OnWallLine = "mid"
                         CurrentPoint.TopMostElement = el
                         Return True
