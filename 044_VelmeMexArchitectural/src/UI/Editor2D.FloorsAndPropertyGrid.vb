@@ -182,9 +182,9 @@ Namespace UI
                         UpdateHelp(polylineTool.Name)
                         polylineTool.InitializePropertyGrid(_XPGrid, selection)
                     Case TypeOf o(0) Is Rectangle
-                        Dim polylineTool As Tools.RectangleTool = DirectCast(gettool("RectangleTool"), Tools.RectangleTool)
-                        UpdateHelp(polylineTool.Name)
-                        polylineTool.InitializePropertyGrid(_XPGrid, selection)
+                        Dim rectangleTool As Tools.RectangleTool = DirectCast(gettool("RectangleTool"), Tools.RectangleTool)
+                        UpdateHelp(rectangleTool.Name)
+                        rectangleTool.InitializePropertyGrid(_XPGrid, selection)
                     Case TypeOf o(0) Is Circle
                         Dim circletool As Tools.circletool = DirectCast(gettool("CircleTool"), Tools.circletool)
                         UpdateHelp(circletool.Name)
