@@ -319,8 +319,7 @@ Partial Public NotInheritable Class Editor2D
   Friend Function vdActionDraw(ByVal sender As System.Object, ByVal action As System.Object,
                                ByVal isHideMode As Boolean, ByRef Cancel As Boolean) As ActionDrawResult
 
-    Dim result = _ActiveTool.ActionDraw(sender, action, isHideMode, Cancel)
-    Return result
+    Return _ActiveTool.ActionDraw(sender, action, isHideMode, Cancel)
 
   End Function
 
