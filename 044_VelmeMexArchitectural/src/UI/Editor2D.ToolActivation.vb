@@ -64,8 +64,8 @@ Partial Public NotInheritable Class Editor2D
         ElseIf TypeOf tool Is OptionButton Then
             If tool.Parent IsNot Nothing Then
                 If TypeOf tool.Parent Is PopupMenu Then
-                    Dim but = DirectCast(tool.Parent, PopupMenu)
-                    but.Checked = False
+                    Dim parentPopup = DirectCast(tool.Parent, PopupMenu)
+                    parentPopup.Checked = False
                 End If
             End If
         End If
@@ -85,10 +85,10 @@ Partial Public NotInheritable Class Editor2D
         StoreToolName(toolname)
         If toolname.ToLowerInvariant = "zoomtool" Then
             Dim zoomtool = DirectCast(_toolset.GetTool(toolname), PopupMenu)
-            Dim istool = DirectCast(zoomtool.Tag, OptionButton)
+            Dim selectedOption = DirectCast(zoomtool.Tag, OptionButton)
             ' Zoom extents acts at once and returns without changing the active tool or its button
             ' state.
-            If istool.Key.ToLowerInvariant = "zoomextends" Then
+            If selectedOption.Key.ToLowerInvariant = "zoomextends" Then
                 Me._vd.BaseControl.ActiveDocument.ZoomExtents()
                 Me._vd.BaseControl.ActiveDocument.Redraw(True)
                 zoomtool.Checked = False
@@ -177,8 +177,8 @@ Partial Public NotInheritable Class Editor2D
         If cmd.ToLowerInvariant = "pan" Then Return True
         If cmd.ToLowerInvariant = "zoomtool" Then
             Dim zoomtool = DirectCast(Me.ToolSet.GetTool("ZoomTool"), PopupMenu)
-            Dim istool = DirectCast(zoomtool.Tag, OptionButton)
-            If istool.Key.ToLowerInvariant = "pan" Then Return True
+            Dim selectedOption = DirectCast(zoomtool.Tag, OptionButton)
+            If selectedOption.Key.ToLowerInvariant = "pan" Then Return True
         End If
         Return False
     End Function
