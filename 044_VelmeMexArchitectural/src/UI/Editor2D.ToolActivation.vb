@@ -114,8 +114,7 @@ Partial Public NotInheritable Class Editor2D
         ElseIf TypeOf tool Is OptionButton Then
             If tool.Parent IsNot Nothing Then
                 If TypeOf tool.Parent Is PopupMenu Then
-                    Dim um = DirectCast(tool.Parent, PopupMenu)
-                    Dim parent = um
+                    Dim parent = DirectCast(tool.Parent, PopupMenu)
                     ' The parent popup remembers this option in Tag and takes its tooltip and
                     ' icons, so a later click on the popup reuses it.
                     parent.Tag = tool
