@@ -144,8 +144,7 @@ Partial Public Class WallTool
                         End Select
                     Case "elevation"
                         ' The command must be an ArchElementCommand, or the cast throws.
-                        Dim lmainWall = lWall
-                        DirectCast(c, ArchElementCommand).ExtraElementsToResketch.AddRange(lmainWall.GetOpenings)
+                        DirectCast(c, ArchElementCommand).ExtraElementsToResketch.AddRange(lWall.GetOpenings)
                 End Select
             End If
         Next change
