@@ -141,7 +141,7 @@ Public Class Polyline
 #Region "Properties"
 
 
-    Public Property fez As Geometry.Polyline
+    Public Property Polyline As Geometry.Polyline
         Get
             Return _Polyline
         End Get
@@ -251,7 +251,7 @@ Public Class Polyline
     End Property
 #End Region
     Public Overrides Sub Displace(DisplacementVector As Geometry.Line)
-        fez = fez.GetDisplaced(DisplacementVector)
+        Polyline = Polyline.GetDisplaced(DisplacementVector)
         UpdateGeometry()
     End Sub
     Public Overrides Function IsPointInside(p As Point, Optional Threshold As Double = 0.05) As Boolean
@@ -259,13 +259,13 @@ Public Class Polyline
         ' A hatched polyline is hit anywhere in its area; an unhatched one only within Threshold
         ' of an edge.
         If HatchPattern.Trim <> "" Then
-            If fez.HasBulges Then
-                Return fez.IsPointInsideWithBulge(p)
+            If Polyline.HasBulges Then
+                Return Polyline.IsPointInsideWithBulge(p)
             Else
-                Return fez.Includes(p)
+                Return Polyline.Includes(p)
             End If
         Else
-            For Each ps In fez.PolySegments
+            For Each ps In Polyline.PolySegments
                 Dim a = ps.GetProjection(p)
                 ' Segments with no projection of the point are skipped.
                 If a IsNot Nothing AndAlso a.Distance2D(p) < Threshold Then Return True
@@ -284,7 +284,7 @@ Public Class Polyline
         _Grips.Clear()
         'Make grips
         Dim k = 0
-        For Each ps In fez.PolySegments
+        For Each ps In Polyline.PolySegments
             _Grips.Add(New aPoint(ps.StartVertex, Me, aPoint.PointType.PolylinePoint))
             Dim p = New aPoint(ps.MidPoint, Me, aPoint.PointType.PolylineEdgePoint)
             ' The edge grip carries its segment's endpoints so the segment can be identified from
@@ -295,16 +295,16 @@ Public Class Polyline
         Next
         ' After the loop k equals the segment count, which for an open polyline is the index of
         ' the last vertex.
-        If Not fez.IsClosed Then _Grips.Add(New aPoint(fez.Vertexes(k), Me, aPoint.PointType.PolylinePoint))
+        If Not Polyline.IsClosed Then _Grips.Add(New aPoint(Polyline.Vertexes(k), Me, aPoint.PointType.PolylinePoint))
 
         ' IsPointInside rejects by this box first, so it must be rebuilt whenever the polyline
         ' changes.
-        _BoundingBox = New Geometry.Box({fez})
+        _BoundingBox = New Geometry.Box({Polyline})
     End Sub
     Public Overrides Function GetOutline(Document As VectorDraw.Professional.vdObjects.vdDocument, color As System.Drawing.Color, mouseDownPoint As aPoint) As List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         Dim ret As New List(Of VectorDraw.Professional.vdPrimaries.vdFigure)
         ' The outline is always drawn closed, even for an open polyline.
-        ret.Add(fez.ToVdPolyline(Document, color, VdConstLineWeight.vdLnWt000, Geometry.Polyline.ClosedFlagArgument.Closed))
+        ret.Add(Polyline.ToVdPolyline(Document, color, VdConstLineWeight.vdLnWt000, Geometry.Polyline.ClosedFlagArgument.Closed))
         Return ret
     End Function
     Public Overrides Function GetSketch(Document As VectorDraw.Professional.vdObjects.vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, Optional forFloor As Floor = Nothing) As Sketches.Sketch
@@ -313,7 +313,7 @@ Public Class Polyline
         UpdateGeometry()
 
         Dim pl As vdPolyline
-        pl = fez.ToVdPolyline(Document)
+        pl = Polyline.ToVdPolyline(Document)
         pl.PenColor.SystemColor = IIf(sketchType = Sketcher2D.SketchType.Pale, Color.LightGray, LineColor)
         ' Black or unset pens become foreground colour so they stay visible against the view
         ' background.
@@ -324,7 +324,7 @@ Public Class Polyline
             pl.PenColor.SystemColor = Color.FromArgb(0, 255, 0)
             If ActiveVertex >= 0 Then
                 ' ActiveVertex must be a valid index into Vertexes.
-                Dim c = New vdCircle(Document, fez.Vertexes(ActiveVertex).TogPoint, 0.08)
+                Dim c = New vdCircle(Document, Polyline.Vertexes(ActiveVertex).TogPoint, 0.08)
                 c.HatchProperties = New vdHatchProperties(VdConstFill.VdFillModeSolid)
                 c.HatchProperties.FillColor.AlphaBlending = 180
                 c.HatchProperties.FillColor.SystemColor = System.Drawing.Color.Red

@@ -260,7 +260,7 @@ Namespace Tools
             End If
             ' The first and last vertices keep fixed coordinates. With 5 vertices, only indices 1
             ' to 3 become editable.
-            Dim CanEdit As Boolean = ActiveIndex > 0 And ActiveIndex < pl.fez.Vertexes.Count - 1
+            Dim CanEdit As Boolean = ActiveIndex > 0 And ActiveIndex < pl.Polyline.Vertexes.Count - 1
             sender.Properties("Polyline.Vertexes").SubProperty("X").AllowEdit = CanEdit
             sender.Properties("Polyline.Vertexes").SubProperty("Y").AllowEdit = CanEdit
             sender.UpdateProperties(False, False)
@@ -276,10 +276,10 @@ Namespace Tools
             Dim q As New VectorDraw.Professional.vdFigures.vdPolyline
             q.SetUnRegisterDocument(vd.BaseControl.ActiveDocument)
             q.setDocumentDefaults()
-            q.Flag = IIf(Pline.fez.IsClosed, VdConstPlineFlag.VD_CLOSED, VdConstPlineFlag.VD_OPEN)
+            q.Flag = IIf(Pline.Polyline.IsClosed, VdConstPlineFlag.VD_CLOSED, VdConstPlineFlag.VD_OPEN)
             q.PenColor.SystemColor = Color.Red
             If DownPoint.Type = aPoint.PointType.PolylinePoint Then
-                For Each vt As Geometry.Vertex In Pline.fez.Vertexes
+                For Each vt As Geometry.Vertex In Pline.Polyline.Vertexes
                     ' Every vertex equal to the grabbed point follows the cursor, including
                     ' duplicates at the same coordinates.
                     If vt = DownPoint Then
@@ -295,7 +295,7 @@ Namespace Tools
                 ' Both edge end points shift by the angle and distance from the grab point to the
                 ' cursor, which keeps the edge parallel to its original.
                 Dim nln As Geometry.Line = ln.GetDisplaced(DownPoint.GetAngle(CurrentPoint), DownPoint.Distance2D(CurrentPoint))
-                For Each vt As Geometry.Vertex In Pline.fez.Vertexes
+                For Each vt As Geometry.Vertex In Pline.Polyline.Vertexes
                     If vt = ln.FromPoint Then
                         q.VertexList.Add(nln.FromPoint.X, nln.FromPoint.Y, 0, 0)
                     ElseIf vt = ln.ToPoint Then
@@ -306,7 +306,7 @@ Namespace Tools
                 Next
             Else
                 ' Any other grab point moves the whole polyline by the same offset.
-                For Each vt As Geometry.Vertex In Pline.fez.Vertexes
+                For Each vt As Geometry.Vertex In Pline.Polyline.Vertexes
                     Dim d As Geometry.Point = vt.GetDisplaced(DownPoint, CurrentPoint)
                     q.VertexList.Add(d.X, d.Y, 0, 0)
                 Next
@@ -325,7 +325,7 @@ Namespace Tools
             Dim lret As New List(Of UndoableChange)
 
             If FromPoint.Type = aPoint.PointType.PolylinePoint Then
-                For Each vt As Geometry.Point In pline.fez.Vertexes
+                For Each vt As Geometry.Point In pline.Polyline.Vertexes
                     If vt = FromPoint Then
                         lret.Add(New UndoableChange(vt, "X", CurrentPoint.X, vt.X, Nothing, ""))
                         lret.Add(New UndoableChange(vt, "Y", CurrentPoint.Y, vt.Y, Nothing, "") With {.ElementModified = pline})
@@ -334,7 +334,7 @@ Namespace Tools
             ElseIf FromPoint.Type = aPoint.PointType.PolylineEdgePoint Then
                 Dim ln As Geometry.Line = CType(FromPoint.ExtraProperties, Geometry.Line)
                 Dim nln As Geometry.Line = ln.GetDisplaced(FromPoint.GetAngle(CurrentPoint), FromPoint.Distance2D(CurrentPoint))
-                For Each vt As Geometry.Point In pline.fez.Vertexes
+                For Each vt As Geometry.Point In pline.Polyline.Vertexes
                     If vt = ln.FromPoint Then
                         lret.Add(New UndoableChange(vt, "X", nln.FromPoint.X, vt.X, Nothing, ""))
                         lret.Add(New UndoableChange(vt, "Y", nln.FromPoint.Y, vt.Y, Nothing, "") With {.ElementModified = pline})
@@ -344,7 +344,7 @@ Namespace Tools
                     End If
                 Next
             Else
-                For Each vt As Geometry.Point In pline.fez.Vertexes
+                For Each vt As Geometry.Point In pline.Polyline.Vertexes
                     Dim d As Geometry.Point = vt.GetDisplaced(FromPoint, CurrentPoint)
                     lret.Add(New UndoableChange(vt, "X", d.X, vt.X, Nothing, ""))
                     lret.Add(New UndoableChange(vt, "Y", d.Y, vt.Y, Nothing, "") With {.ElementModified = pline})
@@ -477,9 +477,9 @@ Namespace Tools
             ' The number is the count of all polylines in the building plus one. With 3 existing,
             ' the name ends in "Polyline 4". After deletions this name can repeat.
             pl.Name = _Strings.LocalizedString("Polyline") & " " & (Building.CountElements(GetType(Polyline)) + 1).ToString
-            pl.fez.IsClosed = lclosed
+            pl.Polyline.IsClosed = lclosed
             For Each p As aPoint In Points
-                pl.fez.Vertexes.Add(New Geometry.Vertex(p, 0))
+                pl.Polyline.Vertexes.Add(New Geometry.Vertex(p, 0))
             Next
 
             Dim lChanges As New List(Of UndoableChange)
@@ -498,7 +498,7 @@ Namespace Tools
                 ' Segment i (zero-based) gives insert position i + 1, between its two end points.
                 ' A click on the second segment inserts at 2.
                 Dim pos As Integer = 1
-                For Each lseg As Geometry.Line In pl.fez.LineSegments
+                For Each lseg As Geometry.Line In pl.Polyline.LineSegments
                     ' Snapping projects the click onto the polyline, so a tolerance of 1e-6 is
                     ' enough to find the segment.
                     If lseg.PointOnLine(pt, 0.000001) Then
@@ -508,10 +508,10 @@ Namespace Tools
                 Next
                 ' A position past the last inner slot wraps to 0. With 4 vertices, position 4
                 ' becomes 0 and the vertex goes to the front.
-                If pos > pl.fez.Vertexes.Count - 1 Then
+                If pos > pl.Polyline.Vertexes.Count - 1 Then
                     pos = 0
                 End If
-                lChanges.Add(UndoableChange.AddToList(New Geometry.Vertex(pt.X, pt.Y, 0, 0, Building.LengthUnit), pl.fez.Vertexes, Nothing, "", pos))
+                lChanges.Add(UndoableChange.AddToList(New Geometry.Vertex(pt.X, pt.Y, 0, 0, Building.LengthUnit), pl.Polyline.Vertexes, Nothing, "", pos))
                 lChanges(0).ElementModified = pl
 
                 ' Selecting the polyline puts it in the property grid, so the new vertex list is
@@ -528,17 +528,17 @@ Namespace Tools
                 Dim pl As Polyline = CType(pt.TopMostElement, Polyline)
                 ' A polyline keeps at least two vertices. Clicks on a two-vertex polyline are
                 ' ignored.
-                If pl.fez.Vertexes.Count = 2 Then Exit Sub
+                If pl.Polyline.Vertexes.Count = 2 Then Exit Sub
                 Dim lChanges As New List(Of UndoableChange)
                 Dim pos As Integer = 0
-                For Each vt As Geometry.Vertex In pl.fez.Vertexes
+                For Each vt As Geometry.Vertex In pl.Polyline.Vertexes
                     ' Snapping copied the vertex coordinates into the point, so the equality
                     ' matches. Only the first matching vertex is removed.
                     If vt = pt Then
-                        lChanges.Add(UndoableChange.RemoveFromList(vt, pl.fez.Vertexes, Nothing, "", -1))
+                        lChanges.Add(UndoableChange.RemoveFromList(vt, pl.Polyline.Vertexes, Nothing, "", -1))
                         ' Removing from three vertices leaves two, which cannot form a closed
                         ' shape, so IsClosed is cleared in the same command.
-                        If pl.fez.Vertexes.Count = 3 Then lChanges.Add(New UndoableChange(pl.fez, "IsClosed", False, pl.fez.IsClosed, Nothing, ""))
+                        If pl.Polyline.Vertexes.Count = 3 Then lChanges.Add(New UndoableChange(pl.Polyline, "IsClosed", False, pl.Polyline.IsClosed, Nothing, ""))
                         Exit For
                     End If
                     pos += 1
@@ -577,7 +577,7 @@ Namespace Tools
             For Each Pline As Polyline In _Plines
                 If Pline.IsPointInside(ret, off) Then
                     If _mode = Modes.DeleteVertex Then
-                        For Each v As Geometry.Vertex In Pline.fez.Vertexes
+                        For Each v As Geometry.Vertex In Pline.Polyline.Vertexes
                             ' Snaps only to a vertex closer than the tolerance. Otherwise the
                             ' point is left unsnapped.
                             If v.Distance2D(ret) < off Then
@@ -589,7 +589,7 @@ Namespace Tools
                             End If
                         Next
                     ElseIf _mode = Modes.AddVertex Then
-                        Dim p2 As Geometry.Point = ret.GetProjection(Pline.fez, True)
+                        Dim p2 As Geometry.Point = ret.GetProjection(Pline.Polyline, True)
                         If p2 IsNot Nothing Then
                             ret.Type = aPoint.PointType.PolylinePoint
                             ret.TopMostElement = Pline
