@@ -126,15 +126,15 @@ Public Class frmElementsList
         End Get
     End Property
 
-    Private Sub SelectToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuSelect.Click
+    Private Sub cmnuSelect_Click(sender As Object, e As EventArgs) Handles cmnuSelect.Click
         RaiseEvent ElementSelected(SelectedElement, True, False, False)
     End Sub
 
-    Private Sub FocusIn2DToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuFocusIn2D.Click
+    Private Sub cmnuFocusIn2D_Click(sender As Object, e As EventArgs) Handles cmnuFocusIn2D.Click
         RaiseEvent ElementSelected(SelectedElement, False, True, False)
     End Sub
 
-    Private Sub FocusIn3DToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles cmnuFocusin3D.Click
+    Private Sub cmnuFocusin3D_Click(sender As Object, e As EventArgs) Handles cmnuFocusin3D.Click
         RaiseEvent ElementSelected(SelectedElement, False, False, True)
     End Sub
 

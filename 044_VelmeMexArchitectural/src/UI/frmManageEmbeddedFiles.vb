@@ -159,7 +159,7 @@ Public Class frmManageEmbeddedFiles
         Add()
     End Sub
 
-    Private Sub cmnuDelete_Click(sender As Object, e As EventArgs) Handles cmnuRemove.Click
+    Private Sub cmnuRemove_Click(sender As Object, e As EventArgs) Handles cmnuRemove.Click
         If ActiveFile Is Nothing Then Exit Sub
         Dim Question As String = Replace(_Strings.LocalizedString("QuestionRemoveEmbedded"), "@", ActiveFile.Name)
         Dim CommandResult As MsgBoxResult = MsgBox(Question, MsgBoxStyle.Question Or MsgBoxStyle.YesNo)

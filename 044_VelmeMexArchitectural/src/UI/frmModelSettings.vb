@@ -78,7 +78,7 @@ Public Class frmModelSettings
 
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles checkEmptyCustomRenderTypeName.CheckedChanged
+    Private Sub checkEmptyCustomRenderTypeName_CheckedChanged(sender As Object, e As EventArgs) Handles checkEmptyCustomRenderTypeName.CheckedChanged
 
     End Sub
 

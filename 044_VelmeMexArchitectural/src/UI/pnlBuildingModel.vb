@@ -86,7 +86,7 @@ Public Class pnlBuildingModel
     Public Sub New(building As Building, units As Units, containerPanel As Panel, extraTools As IEditingTools)
         MyBase.New
         Logger.Log("pnlBuildingModel constructor start", "Architectural")
-        ' While _ChangeByCode is True, SplitContainer1_SplitterMoved ignores splitter moves, so
+        ' While _ChangeByCode is True, SplitTreeVD_PropertyThumb_SplitterMoved ignores splitter moves, so
         ' layout during construction is not written into ViewSettings.SplitterDistance.
         _ChangeByCode = True
         InitializeComponent()
@@ -911,7 +911,7 @@ Public Class pnlBuildingModel
     ''' Splitter moves are saved only when the user makes them after the panel is placed into its
     ''' container. Moves made by code or during the initial layout are ignored.
     ''' </summary>
-    Private Sub SplitContainer1_SplitterMoved(sender As Object, e As System.Windows.Forms.SplitterEventArgs) Handles SplitTreeVD_PropertyThumb.SplitterMoved
+    Private Sub SplitTreeVD_PropertyThumb_SplitterMoved(sender As Object, e As System.Windows.Forms.SplitterEventArgs) Handles SplitTreeVD_PropertyThumb.SplitterMoved
         If _ChangeByCode Then Exit Sub
         If Not PlacedIntoContainer Then Exit Sub
         _Building.ViewSettings.SplitterDistance = SplitTreeVD_PropertyThumb.SplitterDistance
@@ -946,7 +946,7 @@ Public Class pnlBuildingModel
     ''' Selection follows the tree only while the checkbox is checked. Elements on other floors are
     ''' ignored; the active floor does not change.
     ''' </summary>
-    Private Sub ProjectTree12_AfterSelect(sender As Object, e As System.Windows.Forms.TreeViewEventArgs) Handles ProjectTree.AfterSelect
+    Private Sub ProjectTree_AfterSelect(sender As Object, e As System.Windows.Forms.TreeViewEventArgs) Handles ProjectTree.AfterSelect
         If Not checkSelectElementsInLayout.Checked Then Exit Sub
         If TypeOf e.Node.Tag Is Element Then
             Dim element = DirectCast(e.Node.Tag, Element)

@@ -715,7 +715,7 @@ Public Class pnlLibThermalBridges : Inherits UserControl
         End If
     End Sub
 
-    Private Sub DBGrid1_DoubleClickRow(sender As Object, e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) Handles GridTBridges.DoubleClickRow
+    Private Sub GridTBridges_DoubleClickRow(sender As Object, e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) Handles GridTBridges.DoubleClickRow
         If Not e.Row.IsDataRow Then Exit Sub
         ' Searches only the children of the selected category node for the row's bridge.
         Dim oNode = Treeview.GetTreeNodeByTag(e.Row.ListObject, MyTree.SelectedNode.Nodes)

@@ -485,7 +485,7 @@ Public Class frmSelectLibConstructionTypes
         UpdateControls()
     End Sub
 
-    Private Sub btnAddToFavorites_Click(sender As Object, e As EventArgs) Handles buttonAddToFavorites.Click
+    Private Sub buttonAddToFavorites_Click(sender As Object, e As EventArgs) Handles buttonAddToFavorites.Click
 
         If _pnlCType.ActiveConstructionType(False) IsNot Nothing Then AddToFavorites(_pnlCType.ActiveConstructionType(False))
         UpdateControls()

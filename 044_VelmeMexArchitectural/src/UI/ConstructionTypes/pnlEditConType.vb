@@ -982,7 +982,7 @@ Public Class pnlEditConType
         End If
     End Sub
 
-    Private Sub _xCTypePropGrid_Validating(sender As Object, Propdata As PropData, NewValue As Object, ByRef IsValid As Boolean) Handles _xpGrid.Validating
+    Private Sub _xpGrid_Validating(sender As Object, Propdata As PropData, NewValue As Object, ByRef IsValid As Boolean) Handles _xpGrid.Validating
         Dim path As String = Propdata.Path.ToLowerInvariant
         Select Case path
             Case "code"
@@ -1084,7 +1084,7 @@ Public Class pnlEditConType
         If Me.Locked Then Return
         EnableDisableTools()
     End Sub
-    Private Sub xGridSurfaces_ChangedData(ByVal sender As XControl, ByVal cmd As Undo.Command) Handles _xGridDetails.ChangedData
+    Private Sub _xGridDetails_ChangedData(ByVal sender As XControl, ByVal cmd As Undo.Command) Handles _xGridDetails.ChangedData
         RaiseEvent DataChanged(cmd, Me)
         UpdateControls()
     End Sub

@@ -996,7 +996,7 @@ Public Class pnlLibConstructionTypes
 
 #Region "PANEL CTYPE"
 
-    Private Sub _pnlCType_DataChanged(ByVal cmd As VelmeMex.Undo.Command, ByVal sender As Object) Handles _pnlEditConType.DataChanged
+    Private Sub _pnlEditConType_DataChanged(ByVal cmd As VelmeMex.Undo.Command, ByVal sender As Object) Handles _pnlEditConType.DataChanged
 
         Dim t As TreeNode = Treeview.GetTreeNodeByTag(_ActiveConstructionType, MyTree.Nodes)
         If t IsNot Nothing Then t.Text = _ActiveConstructionType.CodeU
@@ -1005,19 +1005,19 @@ Public Class pnlLibConstructionTypes
 
     End Sub
 
-    Private Sub _pnlCType_FocusRibbonTab(ByVal key As String) Handles _pnlEditConType.FocusRibbonTab
+    Private Sub _pnlEditConType_FocusRibbonTab(ByVal key As String) Handles _pnlEditConType.FocusRibbonTab
 
         RaiseEvent FocusRibbonTab(key)
 
     End Sub
 
-    Private Sub _pnlCType_GetTool(toolKey As String, ByRef tool As Toolsets.Tool) Handles _pnlEditConType.GetTool
+    Private Sub _pnlEditConType_GetTool(toolKey As String, ByRef tool As Toolsets.Tool) Handles _pnlEditConType.GetTool
 
         RaiseEvent GetTool(toolKey, tool)
 
     End Sub
 
-    Private Sub _pnlCType_UpdateVisualisedToolset(ToolElement As Object, DeleteExisting As Boolean) Handles _pnlEditConType.UpdateVisualisedToolset
+    Private Sub _pnlEditConType_UpdateVisualisedToolset(ToolElement As Object, DeleteExisting As Boolean) Handles _pnlEditConType.UpdateVisualisedToolset
 
         RaiseEvent UpdateVisualisedToolset(ToolElement, DeleteExisting)
 
@@ -1103,13 +1103,13 @@ Public Class pnlLibConstructionTypes
         _pnlEditConType.ActiveConstructionType(False) = _ActiveConstructionType
     End Sub
 
-    Private Sub DBGridCTypes_DoubleClickRow(sender As Object, e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) Handles GridConstructionTypes.DoubleClickRow
+    Private Sub GridConstructionTypes_DoubleClickRow(sender As Object, e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) Handles GridConstructionTypes.DoubleClickRow
         Dim c As ConstructionType = CType(GridConstructionTypes.ActiveRow.ListObject, ConstructionType)
         Dim n As TreeNode = Treeview.GetTreeNodeWithUniqueID(c.guid.ToString, MyTree.Nodes)
         If n IsNot Nothing Then Me.MyTree.SelectedNode = n
     End Sub
 
-    Private Sub DBGridCTypes_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles GridConstructionTypes.InitializeLayout
+    Private Sub GridConstructionTypes_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles GridConstructionTypes.InitializeLayout
         e.Layout.Bands(0).Columns("Name").Width = 400
     End Sub
 
@@ -1181,7 +1181,7 @@ Public Class pnlLibConstructionTypes
 
 
     ''' <summary>
-    ''' The edit panel's DataChanged is also handled by _pnlCType_DataChanged, which sets the active
+    ''' The edit panel's DataChanged is also handled by _pnlEditConType_DataChanged, which sets the active
     ''' type's node text to its CodeU. This handler sets the selected node's text to CodeU.
     ''' </summary>
     Private Sub _Controls_ControlChangedData() Handles _Controls.ControlChangedData, _XGridConstructionTypes.ChangedData, _pnlEditConType.DataChanged
