@@ -164,7 +164,7 @@ Public Class HatchPattern
     ''' </summary>
     Private Shared Sub LoadHatches(d As vdDocument)
         Dim hlib As New Hatches()
-        For Each h As HatchPattern In hlib.a
+        For Each h As HatchPattern In hlib.Hatches
             Dim p As vdHatchPattern = h.TovdHatchPattern
             d.HatchPatterns.AddItem(p)
         Next

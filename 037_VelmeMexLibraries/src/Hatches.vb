@@ -28,7 +28,7 @@ Public Class Hatches
         _Hatches.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)
     End Sub
 
-    Public ReadOnly Property a As TList(Of HatchPattern)
+    Public ReadOnly Property Hatches As TList(Of HatchPattern)
         Get
             Return _Hatches
         End Get
@@ -58,7 +58,7 @@ Public Class Hatches
     ''' document.
     ''' </summary>
     Public Sub LoadAllInto(d As vdDocument)
-        For Each h As HatchPattern In Me.a
+        For Each h As HatchPattern In Me.Hatches
             Dim p As vdHatchPattern = h.TovdHatchPattern
             d.HatchPatterns.AddItem(p)
         Next
