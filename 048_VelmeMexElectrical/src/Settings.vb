@@ -702,7 +702,7 @@ Public Class Settings
             _PVNetMeteringPackageGUID.Value = value.guid.ToString
         End Set
         Get
-            For Each Package In Libraries.NetMeteringPackages.SharedLib.cga
+            For Each Package In Libraries.NetMeteringPackages.SharedLib.NetMeteringPackages
                 ' This is the same case-insensitive lookup as PPCSupply. Each call scans the whole
                 ' shared package list.
                 If Package.guid.ToString.ToLowerInvariant = _PVNetMeteringPackageGUID.Value.ToLowerInvariant Then

@@ -39,7 +39,7 @@ Public Class NetMeteringPackages
         Open(Me)
     End Sub
 
-    Public ReadOnly Property cga As ExtendedList(Of NetMeteringPackage)
+    Public ReadOnly Property NetMeteringPackages As ExtendedList(Of NetMeteringPackage)
         Get
             Return _NetMeteringPackages
         End Get

@@ -310,7 +310,7 @@ Namespace Tests
 
         <TestMethod()> Public Sub NetMeteringPackagesStandUnderTheirManufacturersPhases()
             ' The packages library lists a package under its manufacturer's category of its phases.
-            Assert.IsTrue(NetMeteringPackages.SharedLib.cga.All(Function(p) p.Manufacturer.Categories.Any(Function(c) c.ID = p.Phases)))
+            Assert.IsTrue(NetMeteringPackages.SharedLib.NetMeteringPackages.All(Function(p) p.Manufacturer.Categories.Any(Function(c) c.ID = p.Phases)))
         End Sub
 
         <TestMethod(), Timeout(60000)> Public Sub SolarPagePicksThePackageAndUndoLeavesNone()
@@ -321,7 +321,7 @@ Namespace Tests
             host.Show()
             Dim cmd As Undo.Command = Nothing
             AddHandler page.DataChanged, Sub(c, sender) cmd = c
-            Dim package = NetMeteringPackages.SharedLib.cga.Last
+            Dim package = NetMeteringPackages.SharedLib.NetMeteringPackages.Last
             ' Answers the dialog: the package's node in its tree, then OK.
             Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()

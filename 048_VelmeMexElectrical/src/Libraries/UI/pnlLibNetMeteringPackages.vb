@@ -432,7 +432,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
                 NewPackage = New NetMeteringPackage(_ActiveManufacturer, CategoryID)
             End If
 
-            Dim rootcmd As Command = New Command(UndoableChange.AddToList(NewPackage, _libPackages.cga))
+            Dim rootcmd As Command = New Command(UndoableChange.AddToList(NewPackage, _libPackages.NetMeteringPackages))
             rootcmd.Execute
             RaiseEvent DataChanged(rootcmd, Me)
 
@@ -449,7 +449,7 @@ Public Class pnlLibNetMeteringPackages : Implements IDataChanger
         If CanEdit AndAlso MyTree.SelectedNode IsNot Nothing AndAlso TypeOf MyTree.SelectedNode.Tag Is NetMeteringPackage Then
             Dim NewPackage As NetMeteringPackage = CType(MyTree.SelectedNode.Tag, NetMeteringPackage)
 
-            Dim rootcmd As Command = New Command(UndoableChange.RemoveFromList(NewPackage, _libPackages.cga))
+            Dim rootcmd As Command = New Command(UndoableChange.RemoveFromList(NewPackage, _libPackages.NetMeteringPackages))
             rootcmd.Execute
             RaiseEvent DataChanged(rootcmd, Me)
             ' The selection has not moved since the check above, so this still removes the deleted
