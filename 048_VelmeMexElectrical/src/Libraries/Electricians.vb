@@ -53,13 +53,6 @@ Namespace Libraries
             End Get
         End Property
 
-        ''' <summary>The same list as Electricians, by the short name the panels use.</summary>
-        Public ReadOnly Property cgb() As ExtendedList(Of Electrician)
-            Get
-                Return Me._Electricians
-            End Get
-        End Property
-
         Public Property DefaultElectrician() As Electrician
             Get
                 Return DirectCast(Me._DefaultElectrician.Obj, Electrician)

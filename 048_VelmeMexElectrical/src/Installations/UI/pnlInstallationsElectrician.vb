@@ -169,7 +169,7 @@ Public Class pnlInstallationsElectrician
             Dim found = False
             ' Names match after trimming and invariant lower-casing, so " Name " and "name" count
             ' as the same electrician.
-            If Not libElectricians.cgb.GetItem(Function(item As Electrician) item.Name.Trim.ToLower(System.Globalization.CultureInfo.InvariantCulture) = _project.Electrician.Name.Trim.ToLower(System.Globalization.CultureInfo.InvariantCulture)) Is Nothing Then
+            If Not libElectricians.Electricians.GetItem(Function(item As Electrician) item.Name.Trim.ToLower(System.Globalization.CultureInfo.InvariantCulture) = _project.Electrician.Name.Trim.ToLower(System.Globalization.CultureInfo.InvariantCulture)) Is Nothing Then
                 found = True
             End If
             Dim res = Microsoft.VisualBasic.MsgBoxResult.Yes
@@ -186,7 +186,7 @@ Public Class pnlInstallationsElectrician
             If res = vbYes Then
                 ' A copy is stored so later edits in the project do not alter the library entry.
                 Dim new_Electrician = VelmeMex.Reflection.CopyUtil.GetCopy(_project.Electrician)
-                libElectricians.cgb.Add(new_Electrician)
+                libElectricians.Electricians.Add(new_Electrician)
                 libElectricians.Save()
                 MsgBox(_strings("AddedElectricianToLibrary", new_Electrician.Name), vbInformation)
             End If

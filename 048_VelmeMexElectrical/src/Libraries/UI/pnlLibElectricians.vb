@@ -175,8 +175,8 @@ Partial Public Class pnlLibElectricians
     ''' </summary>
     Private Sub Reload()
         LibUser = New Electricians
-        LibUser.cgb.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)
-        _xElectricians.Datasource = LibUser.cgb
+        LibUser.Electricians.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)
+        _xElectricians.Datasource = LibUser.Electricians
 
         'Add new nodes and set their image
         Dim selected As TreeNode = MyTree.SelectedNode
@@ -229,8 +229,8 @@ Partial Public Class pnlLibElectricians
             Prefix = Treeview.NodePrefix(aNode)
             Select Case Prefix
                 Case "R"
-                    LibUser.cgb.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)
-                    For Each d As Electrician In LibUser.cgb
+                    LibUser.Electricians.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)
+                    For Each d As Electrician In LibUser.Electricians
                         Dim Key As String = "Electrician"
                         If d.Equals(LibUser.DefaultElectrician) Then Key = "DefaultElectrician"
                         ' Both the E node and its M child are keyed by the electrician's guid and
@@ -274,14 +274,14 @@ Partial Public Class pnlLibElectricians
         ' The name uses the count before adding. With 3 electricians the new one is named
         ' "<Electrician> 4". After a delete this can repeat an existing name, because names are
         ' not checked for uniqueness.
-        aUser.Name = _Strings("Electrician") & " " & LibUser.cgb.Count + 1
+        aUser.Name = _Strings("Electrician") & " " & LibUser.Electricians.Count + 1
 
         'Undoable change
         Dim DataChanged As New List(Of Undo.UndoableChange)
-        DataChanged.Add(UndoableChange.AddToList(aUser, LibUser.cgb, Nothing, "", -1))
+        DataChanged.Add(UndoableChange.AddToList(aUser, LibUser.Electricians, Nothing, "", -1))
         ' The count is read before cmd.Execute adds the new electrician, so zero here means this
         ' is the first one. That first electrician becomes the default in the same undo step.
-        If LibUser.cgb.Count = 0 Then
+        If LibUser.Electricians.Count = 0 Then
             'Set as default
             DataChanged.Add(New UndoableChange(LibUser, "DefaultElectrician", aUser, LibUser.DefaultElectrician, Nothing, ""))
         End If
@@ -297,16 +297,16 @@ Partial Public Class pnlLibElectricians
 
     Private Sub DeleteElectrician()
         Dim DataChanged As New List(Of Undo.UndoableChange)
-        DataChanged.Add(UndoableChange.RemoveFromList(_Electrician, LibUser.cgb, Nothing, "", -1))
+        DataChanged.Add(UndoableChange.RemoveFromList(_Electrician, LibUser.Electricians, Nothing, "", -1))
 
         'Set new default
         If _Electrician.Equals(LibUser.DefaultElectrician) Then
             Dim newDefault As Electrician = Nothing
-            If LibUser.cgb.Count > 1 Then
-                If LibUser.cgb(0).Equals(_Electrician) Then
-                    newDefault = LibUser.cgb(1)
+            If LibUser.Electricians.Count > 1 Then
+                If LibUser.Electricians(0).Equals(_Electrician) Then
+                    newDefault = LibUser.Electricians(1)
                 Else
-                    newDefault = LibUser.cgb(0)
+                    newDefault = LibUser.Electricians(0)
                 End If
             End If
             DataChanged.Add(New UndoableChange(LibUser, "DefaultElectrician", newDefault, LibUser.DefaultElectrician, Nothing, ""))
@@ -355,7 +355,7 @@ Partial Public Class pnlLibElectricians
     Private Sub CheckForOldElectricians()
         ' The import is offered only while the library is empty. Because this runs every time the
         ' panel becomes visible, the question repeats until electricians exist.
-        If LibUser.cgb.Count = 0 AndAlso oldElectriciansExist() Then
+        If LibUser.Electricians.Count = 0 AndAlso oldElectriciansExist() Then
             If MsgBox("Εντοπίστηκε παλαιότερη έκδοση του προγράμματος." & vbNewLine & "Θέλετε να γίνει εισαγωγή των ηλεκτρολόγων στην βιβλιοθήκη αναφοράς;", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 ImportOldLibrary("C:\VelmeMex\PanelCADInst\Database\PanelUserLibraries.MDB")
             End If
@@ -411,7 +411,7 @@ Partial Public Class pnlLibElectricians
             For Each dr As DataRow In DS.Tables("Electricians").Rows
                 Dim Mat As New Electrician
                 DataRowConversion.CopyRowToObject(dr, Mat, True, False)
-                LibUser.cgb.Add(Mat)
+                LibUser.Electricians.Add(Mat)
             Next dr
 
             ' The import is saved immediately, then Reload rebuilds the grid and tree from the
