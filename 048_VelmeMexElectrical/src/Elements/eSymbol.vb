@@ -79,7 +79,7 @@ Public Class eSymbol
 #End Region
 
     Public Sub Initialize() Implements INeedsInitialization.Initialize
-        For Each s As Symbol In Symbols.SharedLib.cgc
+        For Each s As Symbol In Symbols.SharedLib.Symbols
             ' Both GUID strings are lower-cased, so a stored value that differs only in letter
             ' case still matches. The first match wins; if none matches, LibSymbol keeps whatever
             ' it held before.

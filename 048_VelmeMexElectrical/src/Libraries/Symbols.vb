@@ -94,13 +94,6 @@ Public Class Symbols
         End Get
     End Property
 
-    ''' <summary>Every symbol of the library, by the short name the elements use to resolve theirs.</summary>
-    Public ReadOnly Property cgc As ExtendedList(Of Symbol)
-        Get
-            Return GetAllSymbols
-        End Get
-    End Property
-
     Public ReadOnly Property Favorites As ExtendedList(Of Favorite(Of Symbol))
         Get
             Return Me._Favorites
