@@ -31,15 +31,6 @@ Public Class Hatches
         End Get
     End Property
 
-    ''' <summary>
-    ''' The library's patterns (the same list as HatchPatterns).
-    ''' </summary>
-    Public ReadOnly Property ffc As TList(Of HatchPattern)
-        Get
-            Return MyBase.Hatches
-        End Get
-    End Property
-
     Public Function GetEnumerator() As IEnumerator(Of HatchPattern) Implements IEnumerable(Of HatchPattern).GetEnumerator
         Return HatchPatterns.Cast(Of HatchPattern).GetEnumerator()
     End Function

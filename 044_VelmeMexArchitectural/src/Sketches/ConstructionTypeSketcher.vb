@@ -563,7 +563,7 @@ Namespace Sketches
 		''' </summary>
 		Public Shared Sub LoadHatches(d As vdObjects.vdDocument)
 			Dim ff As New Libraries.Hatches
-			For Each f As VelmeMex.Libraries.HatchPattern In ff.ffc
+			For Each f As VelmeMex.Libraries.HatchPattern In ff.Hatches
 				Dim h As vdPrimaries.vdHatchPattern = f.TovdHatchPattern
 				d.HatchPatterns.AddItem(h)
 			Next f
