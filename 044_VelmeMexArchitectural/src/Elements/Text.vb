@@ -6,14 +6,14 @@ Imports VectorDraw.Professional.vdFigures
 
 Namespace Elements
 ''' <summary>
-''' A single line of text placed in the plan: its string (ffa), insertion point, height, angle in
+''' A single line of text placed in the plan: its string (TextString), insertion point, height, angle in
 ''' degrees and colour.
 ''' </summary>
 Public Class Text
     Inherits Element
     Implements INeedsInitialization
 
-    Private _ffa As New TString("", True, , , "Cat_Text")
+    Private _TextString As New TString("", True, , , "Cat_Text")
     Private _Point As New Point
     Private _Height As New TDouble(0.2, , "N3", 0.001, 100, 0.01, , , True, "Cat_Text")
     Private _Angle As New TDouble(0, , "N1", -360, 360, 1, , , True, "Cat_Text")
@@ -23,7 +23,7 @@ Public Class Text
     End Sub
 
     Public Sub New(text As String, point As Point, floor As Floor, height As Double)
-        _ffa.Value = text
+        _TextString.Value = text
         _Point = point
         Me.Floor = floor
         _Height.Value = height
@@ -43,12 +43,12 @@ Public Class Text
     ''' <summary>
     ''' The text shown.
     ''' </summary>
-    Public Property ffa As String
+    Public Property TextString As String
         Get
-            Return _ffa.Value
+            Return _TextString.Value
         End Get
         Set(value As String)
-            _ffa.Value = value
+            _TextString.Value = value
         End Set
     End Property
 
@@ -99,7 +99,7 @@ Public Class Text
     ''' and turned by its angle.
     ''' </summary>
     Public Overrides Sub UpdateGeometry(Optional Args As Object = Nothing)
-        Dim w = System.Math.Max(1, If(ffa, "").Length) * Height * 0.7
+        Dim w = System.Math.Max(1, If(TextString, "").Length) * Height * 0.7
         Dim a = Geometry.Angle.DToR(Angle, False)
         Dim p1 = New Point(Point)
         Dim p2 = p1.Polar(a, w)
@@ -115,7 +115,7 @@ Public Class Text
 
     Public Overrides Function GetSketch(Document As vdDocument, selected As Boolean, sketchType As Sketcher2D.SketchType, Optional forFloor As Floor = Nothing) As Sketch
         Dim sketch As New Sketch(Me)
-        Dim t As New vdText(Document, ffa, Point.TogPoint(), Height)
+        Dim t As New vdText(Document, TextString, Point.TogPoint(), Height)
         t.Rotation = Geometry.Angle.DToR(Angle, False)
         t.PenColor.SystemColor = If(selected, Color.FromArgb(0, 255, 0), If(sketchType = Sketcher2D.SketchType.Pale, Color.LightGray, Color))
         sketch.Figures.Add(t)
@@ -123,7 +123,7 @@ Public Class Text
     End Function
 
     Public Overrides Function ToString() As String
-        Return ffa
+        Return TextString
     End Function
 End Class
 End Namespace

@@ -149,13 +149,13 @@ Namespace Tools
                 ' Adding pi turns the direction by half a turn. GetMoveTextChanges uses the same
                 ' formula, so the previewed angle equals the committed one.
                 Dim Angle As Double = Geometry.Angle.RToD(CurrentPoint.GetAngle(Text.BoundingBox.Center) + Math.PI, True)
-                lFigures.AddRange(GetTextPreview(Document, Text.ffa, Text.Point, Text.Height, Angle))
+                lFigures.AddRange(GetTextPreview(Document, Text.TextString, Text.Point, Text.Height, Angle))
             Else
                 ' The drag vector from DownPoint to CurrentPoint is applied to a new Point. The
                 ' text itself changes only through undoable changes.
                 Dim p As Geometry.Point = New Geometry.Point(Text.Point)
                 p.Displace(New Geometry.Line(DownPoint, CurrentPoint, ""))
-                lFigures.AddRange(GetTextPreview(Document, Text.ffa, p, Text.Height, Text.Angle))
+                lFigures.AddRange(GetTextPreview(Document, Text.TextString, p, Text.Height, Text.Angle))
             End If
             Return lFigures
         End Function
