@@ -52,7 +52,7 @@ Public Class UnitsTests
         Assert.AreEqual(3.28084, Units.Convert(1, Units.Length.meter, Units.Length.feet), 0.00001)
         Assert.AreEqual(212, Units.Convert(100, Units.Temperature.CelsiusDegrees, Units.Temperature.FahreneitDegrees), 0.000001)
         Assert.AreEqual(1000, Units.Convert(1, Units.Length.meter, Units.Length.mm), 0.000001)
-        ' The units the units panel names by the first commit's names.
+        ' Units the units panel names: m³, MJ, mH2O, cSt, water in kg/s.
         Assert.AreEqual(2500, Units.Convert(2.5, Units.Capacity.m3, Units.Capacity.lit), 0.000001)
         Assert.AreEqual(3600000, Units.Convert(3.6, Units.Energy.MJ, Units.Energy.Joule), 0.001)
         Assert.AreEqual(98.0665, Units.Convert(10, Units.Pressure.mH2O, Units.Pressure.kPa), 0.000001)
