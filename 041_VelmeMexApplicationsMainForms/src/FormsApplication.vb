@@ -304,7 +304,7 @@ Public MustInherit Class FormsApplication
         Dim projectData64 As String = ""
         Try
             If MainForm IsNot Nothing AndAlso TypeOf MainForm.Project Is DataTypes.ISerializable Then
-                projectData64 = Compression.CompressToBase64(Serialization.XMLSerializer.Serialize(CType(MainForm.Project, DataTypes.ISerializable)))
+                projectData64 = Compression.CompressToBase64(Serialization.XMLSerializer.Serialize(MainForm.Project))
             End If
         Catch exc As Exception
             ' A project that cannot be written does not stop the report.

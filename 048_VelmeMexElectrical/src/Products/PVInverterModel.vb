@@ -359,7 +359,7 @@ Public Class PVInverterModel
         ' The switch is rotated a quarter turn about X, then moved half the depth below Center and to half
         ' the extrusion height.
         TurnObjectByX.RotateXMatrix(CDbl(0.5 * Math.PI))
-        Dim pSwitch As Geometry.Point = CenterPoint.Polar(CDbl(-Math.PI / 2), mHeight / 2)
+        Dim pSwitch As Geometry.Point = CenterPoint.Polar(-Math.PI / 2, mHeight / 2)
         pSwitch.Z = 0.5 * mLength
         TurnObjectByX.TranslateMatrix(pSwitch.TogPoint)
         ' These locals hide the class's Height and Length properties for the rest of this method,

@@ -594,7 +594,7 @@ Namespace Tests
             Dim board As Pinakas = Nothing
             Dim dist = DistributionWithBoard(board)
             ShowView(dist, "DistributionViewLOM")
-            Dim grid = CType(CType(dist.ActiveInterface, Control).Controls.Find("GridLOM", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim grid = CType(dist.ActiveInterface.Controls.Find("GridLOM", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
             ' The captions come from the panel's strings (grid name and column key).
             Assert.AreEqual("Designation", grid.DisplayLayout.Bands(0).Columns("Designation").Header.Caption)
         End Sub

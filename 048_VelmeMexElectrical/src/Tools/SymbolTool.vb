@@ -337,7 +337,7 @@ Namespace Tools
                 Return
             End If
             If ViewAction Then Return
-            AddSymbol(CurrentPoint(CType(document.ActiveLayOut.ActiveAction, BaseAction)))
+            AddSymbol(CurrentPoint(document.ActiveLayOut.ActiveAction))
             document.Redraw(True)
         End Sub
 

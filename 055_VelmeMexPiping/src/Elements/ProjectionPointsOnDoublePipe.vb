@@ -24,7 +24,7 @@ Namespace Elements
         ''' </summary>
         Public Shared Function FromPipeAndPoint(pipe As ConnectionPipe, refPoint As Architectural.Elements.aPoint, distanceThreshold As Double) As ProjectionPointsOnDoublePipe
             If pipe Is Nothing OrElse refPoint Is Nothing Then Return Nothing
-            Dim p As Geometry.Point = CType(refPoint, Geometry.Point)
+            Dim p As Geometry.Point = refPoint
             Dim onPipe = Project(pipe, p)
             If onPipe Is Nothing OrElse onPipe.Distance2D(p) > distanceThreshold Then Return Nothing
             Dim twin = pipe.GetTwinPipe()

@@ -76,7 +76,7 @@ Public Class frmSelectRadiatorTypeAndConnectionOptions
         End If
         Dim newOptions = ConnectionOptions
         If Not rt.ConnectionOptions.SequenceEqual(newOptions) Then
-            Dim list As IList = DirectCast(rt.ConnectionOptions, IList)
+            Dim list As IList = rt.ConnectionOptions
             changes.AddRange(UndoableChange.ClearListChanges(list))
             ' Explicit positions, so the options come back in this order once the list is empty.
             For i As Integer = 0 To newOptions.Count - 1
