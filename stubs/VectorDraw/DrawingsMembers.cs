@@ -373,8 +373,7 @@ namespace VectorDraw.Professional.vdObjects
             try
             {
                 VectorDraw.Professional.Internal.DrawingFile.Write(this, temp);
-                var ms = new MemoryStream(File.ReadAllBytes(temp));
-                return ms;
+                return new MemoryStream(File.ReadAllBytes(temp));
             }
             finally { FileName = keep; try { File.Delete(temp); } catch (IOException) { } }
         }

@@ -70,8 +70,7 @@ Namespace Global.VelmeMex.FileSystem
             If folders Is Nothing Then folders = New List(Of DirectoryInfo)
             Dim dir As New DirectoryInfo(root)
             If Not dir.Exists Then Return
-            Dim p As String = If(String.IsNullOrEmpty(pattern), "*", pattern)
-            files.AddRange(dir.GetFiles(p, SearchOption.AllDirectories))
+            files.AddRange(dir.GetFiles(If(String.IsNullOrEmpty(pattern), "*", pattern), SearchOption.AllDirectories))
             folders.AddRange(dir.GetDirectories("*", SearchOption.AllDirectories))
         End Sub
 
