@@ -73,8 +73,8 @@ Namespace Sketches
             If maxDU <= 0 Then maxDU = 1
 
             Dim x As Double = Constants.x_START
-            AddTextToBlock(dc.Document, bl, $"{Strings("VoltageDrop")} ΔU% : {Pinakas.ShortName} {Pinakas.Name}", New gPoint(x, BASE_Y + MAX_BAR_HEIGHT + 30), 5, 0, Constants.LINE_COLOR, CType(0, VdConstHorJust), CType(0, VdConstVerJust), "")
-            AddTextToBlock(dc.Document, bl, Strings("Switchboards"), New gPoint(x, BASE_Y + MAX_BAR_HEIGHT + 20), 4, 0, Constants.LINE_COLOR, CType(0, VdConstHorJust), CType(0, VdConstVerJust), "")
+            AddTextToBlock(dc.Document, bl, $"{Strings("VoltageDrop")} ΔU% : {Pinakas.ShortName} {Pinakas.Name}", New gPoint(x, BASE_Y + MAX_BAR_HEIGHT + 30), 5, 0, Constants.LINE_COLOR, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, "")
+            AddTextToBlock(dc.Document, bl, Strings("Switchboards"), New gPoint(x, BASE_Y + MAX_BAR_HEIGHT + 20), 4, 0, Constants.LINE_COLOR, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, "")
 
             ' Panels of the chain.
             For Each p As Pinakas In chain
@@ -84,7 +84,7 @@ Namespace Sketches
 
             ' Final circuits of the panel.
             x += COLUMN_WIDTH
-            AddTextToBlock(dc.Document, bl, Strings("Circuits"), New gPoint(x, BASE_Y + MAX_BAR_HEIGHT + 20), 4, 0, Constants.LINE_COLOR, CType(0, VdConstHorJust), CType(0, VdConstVerJust), "")
+            AddTextToBlock(dc.Document, bl, Strings("Circuits"), New gPoint(x, BASE_Y + MAX_BAR_HEIGHT + 20), 4, 0, Constants.LINE_COLOR, VdConstHorJust.VdTextHorLeft, VdConstVerJust.VdTextVerBaseLine, "")
             For Each c As Circuit In circuits
                 AddBar(bl, x, c.SingleLineNoFinal, c.Cable.DUtotal, c.Cable.DUmax, maxDU, False)
                 x += COLUMN_WIDTH
@@ -107,8 +107,8 @@ Namespace Sketches
             Dim p0 As New gPoint(x, BASE_Y)
             Dim p1 As New gPoint(x, BASE_Y + MAX_BAR_HEIGHT / maxDU * System.Math.Max(0, du))
             Dim bar As vdPolyline = AddPlineToBlock(dc.Document, bl, Constants.LINE_COLOR, VdConstPlineFlag.PlFlagOPEN, 5, p0, p1)
-            Dim value As vdText = AddTextToBlock(dc.Document, bl, $"{du:N2}%", New gPoint(x, p1.y + 3), TEXT_HEIGHT, 0, PenColors.ByLayer, CType(6, VdConstHorJust), CType(0, VdConstVerJust), "")
-            AddTextToBlock(dc.Document, bl, caption, New gPoint(x, BASE_Y - 6), TEXT_HEIGHT, 0, PenColors.ByLayer, CType(6, VdConstHorJust), CType(0, VdConstVerJust), "")
+            Dim value As vdText = AddTextToBlock(dc.Document, bl, $"{du:N2}%", New gPoint(x, p1.y + 3), TEXT_HEIGHT, 0, PenColors.ByLayer, CType(6, VdConstHorJust), VdConstVerJust.VdTextVerBaseLine, "")
+            AddTextToBlock(dc.Document, bl, caption, New gPoint(x, BASE_Y - 6), TEXT_HEIGHT, 0, PenColors.ByLayer, CType(6, VdConstHorJust), VdConstVerJust.VdTextVerBaseLine, "")
             If Not Double.IsNaN(limit) Then
                 Dim yLimit As Double = BASE_Y + MAX_BAR_HEIGHT / maxDU * limit
                 AddLineToBlock(dc.Document, bl, PenColors.Blue, 0, New gPoint(x - 6, yLimit), New gPoint(x + 6, yLimit), LineTypes.Center)
