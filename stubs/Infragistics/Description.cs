@@ -1,5 +1,5 @@
 // Stand-in for the Infragistics description framework that the project's own description
-// classes (040_InfragisticsWinDescription) build on: the Description base with its record of
+// classes (VelmeMex.InfragisticsWinDescription) build on: the Description base with its record of
 // assigned settings, the attributes the classes carry, the type-description context with which
 // modules register, and the description/metadata types those classes name.
 using System;

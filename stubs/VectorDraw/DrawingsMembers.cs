@@ -1,4 +1,4 @@
-// Stand-in for the parts of the VectorDraw CAD engine that 047_VelmeMex (Drawings) calls, beside
+// Stand-in for the parts of the VectorDraw CAD engine that VelmeMex.Drawings (Drawings) calls, beside
 // the rest of the stand-in: vdObjects.vdPrint (a layout's print settings: it keeps the paper,
 // orientation and window the code sets; nothing is printed), vdxFcnv.ConversionUtilities (the DWG
 // reader/writer: a "DWG" here is a drawing in the stand-in's own plain format, see DrawingFile),
