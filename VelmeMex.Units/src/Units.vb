@@ -976,7 +976,7 @@ Public Class Units
 			Dim result As Double = 0
 			Select Case FromUnit
 				Case Energy.Btu
-					baseValue = nValue * 10550559
+					baseValue = nValue * 1055.0559
 				Case Energy.KCal
 					baseValue = nValue * 4185.8
 				Case Energy.kWh
@@ -988,7 +988,7 @@ Public Class Units
 			End Select
 			Select Case ToUnit
 				Case Energy.Btu
-					result = baseValue / 10550559
+					result = baseValue / 1055.0559
 				Case Energy.KCal
 					result = baseValue / 4185.8
 				Case Energy.kWh

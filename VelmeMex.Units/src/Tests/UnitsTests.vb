@@ -55,6 +55,7 @@ Public Class UnitsTests
         ' Units the units panel names: m³, MJ, mH2O, cSt, water in kg/s.
         Assert.AreEqual(2500, Units.Convert(2.5, Units.Capacity.m3, Units.Capacity.lit), 0.000001)
         Assert.AreEqual(3600000, Units.Convert(3.6, Units.Energy.MJ, Units.Energy.Joule), 0.001)
+        Assert.AreEqual(1055.0559, Units.Convert(1, Units.Energy.Btu, Units.Energy.Joule), 0.0001)
         Assert.AreEqual(98.0665, Units.Convert(10, Units.Pressure.mH2O, Units.Pressure.kPa), 0.000001)
         Assert.AreEqual(0.000001, Units.Convert(1, Units.KinematicViscocity.Centistokes, Units.KinematicViscocity.m2_per_second), 0.000000001)
         Assert.AreEqual(7.2, Units.Convert(2, Units.WaterFlowRate.kg_per_s, Units.WaterFlowRate.m3_per_hour), 0.000001)
