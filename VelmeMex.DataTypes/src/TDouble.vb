@@ -50,13 +50,13 @@ Public Class TDouble
                    Optional CanBeNull As Boolean = False,
                    Optional IsLibraryFieldLater As Boolean = False)
 
-        Me.Value = value
         Me.Serialize = serialize
         Me.CanBeNull = CanBeNull
         Me.IsLibraryFieldLater = IsLibraryFieldLater
 
         ' Create the schema Info portion
         Me.SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, , Category, PropertyType, DisplayZeroValues, ResourceFile)
+        Me.Value = value
 
     End Sub
 
