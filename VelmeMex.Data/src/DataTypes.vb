@@ -4,8 +4,10 @@ Public Class DataTypes
         Select Case sType.ToLowerInvariant()
             Case "string", "varchar", "nvarchar", "text", "ntext", "longtext"
                 Return GetType(String)
-            Case "int", "smallint", "tinyint", "bigint", "system.int32"
+            Case "int", "smallint", "tinyint", "system.int32"
                 Return GetType(Integer)
+            Case "bigint"
+                Return GetType(Long)
             Case "date", "datetime"
                 Return GetType(DateTime)
             Case "double"
@@ -24,10 +26,11 @@ Public Class DataTypes
         Select Case sType.ToLowerInvariant()
             Case "string", "varchar", "nvarchar", "text", "ntext", "longtext"
                 Return sValue
-            Case "int", "smallint", "tinyint", "bigint", "system.int32"
-                ' CInt rounds fractions to even and throws outside the Int32 range, even for
-                ' bigint.
+            Case "int", "smallint", "tinyint", "system.int32"
+                ' CInt rounds fractions to even and throws outside the Int32 range.
                 Return CInt(sValue)
+            Case "bigint"
+                Return CLng(sValue)
             Case "date"
                 Return CDate(sValue)
             Case "datetime"
