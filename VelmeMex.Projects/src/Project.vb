@@ -185,15 +185,14 @@ Public MustInherit Class Project
         Get
             Dim imagebytes As Byte() = _Image.Value
             ' Length 0 or 1 (the initial {0}) means no image. Bytes that cannot be decoded give
-            ' Nothing instead of an exception.
+            ' Nothing instead of an exception. The stream stays open, as the image reads from it
+            ' for as long as it lives.
             If imagebytes.Length > 1 Then
                 Dim ms As New System.IO.MemoryStream(imagebytes)
                 Try
                     Return System.Drawing.Image.FromStream(ms)
                 Catch ex As Exception
                     Return Nothing
-                Finally
-                    ms.Close()
                 End Try
             Else
                 Return Nothing
