@@ -133,11 +133,10 @@ namespace VelmeMex
         public static System.Drawing.Image GetImageFromCompressedBase64(string s)
         {
             // The Base64 text is decoded straight into image bytes. No Deflate step is applied
-            // here.
+            // here. The stream stays open, as the image reads from it for as long as it lives.
             var b = Convert.FromBase64String(s);
             MemoryStream ms = new MemoryStream(b);
             System.Drawing.Image rs = System.Drawing.Image.FromStream(ms);
-            ms.Close();
             return rs;
         }
     }
