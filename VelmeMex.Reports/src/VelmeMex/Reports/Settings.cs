@@ -146,10 +146,10 @@ namespace VelmeMex.Reports
 
                     byte[] decompBuffer = Compression.Decompress(this._Logo.Value);
 
+                        // The stream stays open, as the image reads from it for as long as it lives.
                         MemoryStream ms = new MemoryStream(decompBuffer);
                         this._CachedLogoForHeader = Image.FromStream(ms);
                         Imaging.Utils.ResizeImage(this._CachedLogoForHeader, 100);
-                        ms.Close();
                     
                 }
                 return this._CachedLogoForHeader;
@@ -168,9 +168,9 @@ namespace VelmeMex.Reports
 
                 byte[] decompBuffer = Compression.Decompress(this._Logo.Value);
 
+                // The stream stays open, as the image reads from it for as long as it lives.
                 MemoryStream ms = new MemoryStream(decompBuffer);
                 Image img = Image.FromStream(ms);
-                ms.Close();
 
                 return img;
             }
