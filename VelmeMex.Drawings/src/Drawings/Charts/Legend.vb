@@ -165,7 +165,7 @@ Namespace Drawings.Charts
                     LegendLocation = New Point(ChartWidth - LegendBox.Width - _Margin, _Margin * 2)
                 Case Placements.InsideTopLeft
                     LegendLocation = New Point(_Margin, ChartHeight - LegendBox.Height - _Margin)
-                Case Placements.InsideTopRight
+                Case Placements.InsideTopRight, Placements.AutoSelect
                     LegendLocation = New Point(ChartWidth - LegendBox.Width - _Margin, ChartHeight - LegendBox.Height - _Margin)
                 Case Placements.OutsideTop_RightAlignment
                     ' Sits 10 drawing units plus the margin above the chart, right-aligned to the

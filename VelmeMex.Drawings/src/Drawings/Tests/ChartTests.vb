@@ -28,6 +28,23 @@ Public Class ChartTests
         Assert.IsTrue(xs.Any(Function(x) System.Math.Abs(x - axes.TransformX(30)) < 0.000001))
     End Sub
 
+    ''' <summary>
+    ''' A legend set to AutoSelect is drawn where AutoSelect's fallback puts it: top right.
+    ''' </summary>
+    <Test.TestMethod>
+    Public Sub LegendAutoSelectDrawsTopRight()
+        Dim chart As New Charts.LineChart()
+        chart.AddPolyline(New Geometry.Polyline(New List(Of Geometry.Point) From {New Geometry.Point(0, 0), New Geometry.Point(100, 100)}, False), "Series")
+        chart.Legend.Placement = Charts.Legend.Placements.InsideTopRight
+        chart.Draw(New Document())
+        Dim expected = chart.Legend.FiguresGroup.GetBoundingBox(True)
+        chart.Legend.Placement = Charts.Legend.Placements.AutoSelect
+        chart.Draw(New Document())
+        Dim box = chart.Legend.FiguresGroup.GetBoundingBox(True)
+        Assert.AreEqual(expected.Right, box.Right, 0.000001)
+        Assert.AreEqual(expected.Top, box.Top, 0.000001)
+    End Sub
+
     <Test.TestMethod>
     Public Sub RemoveFigureRecursiveTwoLevelsDown()
         Dim root As New FiguresGroup("root"), child As New FiguresGroup("child"), grandchild As New FiguresGroup("grandchild")
