@@ -155,7 +155,7 @@ Public Class PsychrometricAxes : Inherits Axes
                 ' top edge and the label sits at that end.
                 If pnTr.Y > _Height Then Exit For
             Next
-            FiguresGroup.AddFigure(Doc.CreatePline(True, Constants.PenColors.Blue, 0.2, "0", pl.gPoints.ToArray, VelmeMex.Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.SOLID, 1, ""))
+            FiguresGroup.AddFigure(Doc.CreatePline(True, Constants.PenColors.Blue, 0.2, "0", pl.gPoints.ToArray, VelmeMex.Geometry.Polyline.ClosedFlagArgument.Open, False, Nothing, Constants.LineTypes.SOLID, 1, ""))
             ' Get the last point (This is the point in the upper side of the chart)...
             Dim ver_last As Geometry.Vertex = pl.LastVertex '...get the vertex in the last element
             ' ...Get the previous vertex of the last for the zeer level for the incline angle of the text.
@@ -337,7 +337,7 @@ Public Class PsychrometricAxes : Inherits Axes
                                                                 pl.AddVertexes({v})
                                                         End Sub)
 
-            Me.FiguresGroup.AddFigure(Document.CreatePline(True, Constants.PenColors.Blue, 0, "0", pl.gPoints.ToArray, VelmeMex.Geometry.Polyline.ClosedFlagArgument.Closed, False, Nothing, Constants.LineTypes.SOLID, 1, ""))
+            Me.FiguresGroup.AddFigure(Document.CreatePline(True, Constants.PenColors.Blue, 0, "0", pl.gPoints.ToArray, VelmeMex.Geometry.Polyline.ClosedFlagArgument.Open, False, Nothing, Constants.LineTypes.SOLID, 1, ""))
 
             ' _UpperLimitPolyline
             For i As Integer = 0 To YAxisValues.Count - 1

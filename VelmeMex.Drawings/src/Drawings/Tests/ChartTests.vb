@@ -45,6 +45,19 @@ Public Class ChartTests
         Assert.AreEqual(expected.Top, box.Top, 0.000001)
     End Sub
 
+    ''' <summary>
+    ''' The humidity curves and the saturation curve are open: none closes back to its start.
+    ''' </summary>
+    <Test.TestMethod>
+    Public Sub PsychrometricCurvesAreOpen()
+        Dim chart As New Charts.PsychrometricChart(0, True, False, False, False, "", 200, 200, "Tdb", -10, 50, 60, "N0", True,
+                                                   "W", 0, 30, 30, "N0", True)
+        chart.Draw(New Document())
+        Dim plines = chart.Axes.FiguresGroup.FigureObjects.OfType(Of vdPolyline).ToList
+        Assert.AreEqual(11, plines.Count)
+        Assert.IsFalse(plines.Any(Function(p) p.IsClosed))
+    End Sub
+
     <Test.TestMethod>
     Public Sub RemoveFigureRecursiveTwoLevelsDown()
         Dim root As New FiguresGroup("root"), child As New FiguresGroup("child"), grandchild As New FiguresGroup("grandchild")
