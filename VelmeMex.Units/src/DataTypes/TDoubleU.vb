@@ -17,11 +17,11 @@ Namespace DataTypes
             Unit = 801
             ViewUnit = 801
             _value = 0
+            SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, False, Category, PropertyType, DisplayZeroValues, ResourceFile)
             Me.Value = value
             Me.Serialize = serialize
             Unit = 801
             ViewUnit = 801
-            SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, False, Category, PropertyType, DisplayZeroValues, ResourceFile)
         End Sub
         Private _value As Double
         Public Property Serialize As Boolean Implements ISerializableType.Serialize
@@ -116,11 +116,11 @@ Namespace DataTypes
             Me.Unit = -1
             _viewUnit = -1
             _value = 0
+            SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, False, Category, PropertyType, DisplayZeroValues, ResourceFile)
             Me.Value = value
             Me.Serialize = serialize
             Me.Unit = unit
             ViewUnit = unit
-            SchemaInfo = SchemaInfo.GetSchemaInfo(value, symbol, Format, Min, Max, Increment, OldFieldName, Comments, False, Category, PropertyType, DisplayZeroValues, ResourceFile)
         End Sub
         ''' <summary>
         ''' True for a value the user sets among the element's properties (the snap step), and for a

@@ -62,6 +62,12 @@ Public Class UnitsTests
     End Sub
 
     <TestMethod()>
+    Public Sub InitialInfinityClampsToMax()
+        Assert.AreEqual(10.0, New DataTypes.TDoubleU(Double.PositiveInfinity, Units.Length.meter, Min:=0, Max:=10).Value)
+        Assert.AreEqual(10.0, New DataTypes.TDoubleC(Double.PositiveInfinity, Min:=0, Max:=10).Value)
+    End Sub
+
+    <TestMethod()>
     Public Sub AirFrictionLossKeepsPaPerMAcrossUnitSystems()
         Dim u As New Units With {.UnitSystem = 1}
         Assert.AreEqual(CInt(Units.AirFrictionLoss.Pa_per_m), u.Unit_AirFrictionLoss)
