@@ -156,7 +156,7 @@ Public Class Table : Inherits Element : Implements IVerifiable
 
         t.WordStyleBorders = WordStyleBorders
         t.KeepTogether = KeepTogether
-        t._ActiveRow = _ActiveRow
+        t._ActiveRow = t.Rows.LastOrDefault
         t.Width = Width
         t.Cell_ActiveStyle = Cell_ActiveStyle
         t.Cell_ActiveHorizontalAlignment = Cell_ActiveHorizontalAlignment

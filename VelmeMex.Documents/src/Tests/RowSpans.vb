@@ -46,5 +46,20 @@ Namespace Tests
 
     End Sub
 
+    ''' <summary>
+    ''' A cell added to a copy goes into the copy's rows; the original keeps its cells.
+    ''' </summary>
+    <TestMethod()> Public Sub CellAddedToCopyStaysInTheCopy()
+
+        Dim tbl As New Table(15, 2)
+        tbl.AddCell("A")
+        Dim copy = DirectCast(tbl.Copy, Table)
+        copy.AddCell("B")
+
+        Assert.AreEqual(1, tbl.Cells.Count)
+        Assert.AreEqual(2, copy.Cells.Count)
+
+    End Sub
+
 End Class
 End Namespace
