@@ -467,20 +467,19 @@ Imports VelmeMex.TSystem.ComponentModel
         Dim MyCC As New List(Of UndoableChange)
         Dim MyExt As New ExtendedList(Of Object)
 
-        ' Removals are built first, in current order, and the list is not changed while it is
-        ' enumerated.
+        ' Removals are built first, last item first, so that undo, which runs in reverse, appends
+        ' them back in their first order. The list is not changed while it is enumerated.
         For Each Obj As Object In List
             MyExt.Add(Obj)
-            MyCC.Add(RemoveFromList(Obj, List))
+            MyCC.Insert(0, RemoveFromList(Obj, List))
         Next
 
         MyExt.Reverse()
 
         For Each Obj As Object In MyExt
-            ' Each add is built while the item is still in List, so it records the item's current
-            ' index rather than -1. AddObject uses that index as an insert position when it lies
-            ' within the list.
-            MyCC.Add(AddToList(Obj, List))
+            ' Each add gets a position past the end of the list, so AddObject appends it and the
+            ' items come back in reversed order.
+            MyCC.Add(AddToList(Obj, List, index:=List.Count))
         Next
 
         Return MyCC

@@ -197,5 +197,18 @@ Namespace Tests
         CollectionAssert.AreEqual({"DB1", "DB3", "DB2"}, boards)
     End Sub
 
+    ''' <summary>
+    ''' Reversing a list puts its items in the opposite order, and Undo restores the first order.
+    ''' </summary>
+    <TestMethod()> Public Sub UndoRedoReverseList()
+        Dim undoController As New UndoController(String.Empty, String.Empty)
+        Dim layers As New List(Of String)({"L1", "L2", "L3"})
+        undoController.AddExecute(New Command(UndoableChange.ReverseListChanges(layers)))
+        CollectionAssert.AreEqual({"L3", "L2", "L1"}, layers)
+
+        undoController.UndoLast()
+        CollectionAssert.AreEqual({"L1", "L2", "L3"}, layers)
+    End Sub
+
 End Class
 End Namespace
