@@ -408,7 +408,7 @@ Public Class ResourceFile
 
     Private Shared ReadOnly Property TranslatorFile() As String
         Get
-            Return AppDataRootVelmeMexFolder
+            Return Path.Combine(AppDataRootVelmeMexFolder, "translator.ti")
         End Get
     End Property
 

@@ -40,5 +40,23 @@ Public Class LocalizedStringsTests
         Assert.AreEqual("W1 moved to Level 2", strings("Msg_Moved", "W1", "Level 2"))
     End Sub
 
+    ''' <summary>
+    ''' A translator, marked by translator.ti in the application-data VelmeMex folder, may edit
+    ''' the strings.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub TranslatorMarkerAllowsEditing()
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "VelmeMex")
+        Dim marker As String = IO.Path.Combine(folder, "translator.ti")
+        If IO.File.Exists(marker) Then Assert.Inconclusive("A translator marker is already there")
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(marker, "")
+        Try
+            Assert.IsTrue(ResourceFile.AllowEdit)
+        Finally
+            IO.File.Delete(marker)
+        End Try
+    End Sub
+
 End Class
 End Namespace
