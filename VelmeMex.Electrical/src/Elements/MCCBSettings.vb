@@ -431,7 +431,7 @@ Namespace Elements
                     Case MCCBProtectionUnits.ThermoMagnetic
                         Return "MCCB_SETTINGS_TMU.dwg"
                     Case Else
-                        If Me.ProtectionFunction = MCCBProtectionFunctions.LSI Then
+                        If Me.ProtectionFunction = MCCBProtectionFunctions.LSI OrElse Me.ProtectionFunction = MCCBProtectionFunctions.LSIG Then
                             Return "MCCB_Settings_EU_LSI.dwg"
                         Else
                             Return "MCCB_Settings_EU_LI.dwg"
@@ -534,7 +534,7 @@ Namespace Elements
                     Case MCCBProtectionFunctions.LI, MCCBProtectionFunctions.I
                         Return New ExtendedList(Of Point) From {p1, p5, p6, p2, p3, p4}
 
-                    Case MCCBProtectionFunctions.LSI
+                    Case MCCBProtectionFunctions.LSI, MCCBProtectionFunctions.LSIG
                         If I2 < I3 Then
                             p7 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p2 * Me.I2)
                             p5 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p1 * Me.I1)
@@ -586,7 +586,7 @@ Namespace Elements
                     Case MCCBProtectionFunctions.LI, MCCBProtectionFunctions.I
                         Return New ExtendedList(Of Point) From {p1, p3, p4, p2}
 
-                    Case MCCBProtectionFunctions.LSI
+                    Case MCCBProtectionFunctions.LSI, MCCBProtectionFunctions.LSIG
                         If I2 < I3 Then
                             p6 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_I2 * Me.I2)
                             p3 = p1_base.OnSameCurve(Point.CurveFormulas.x_square_times_y_equal_k, tolerance_p1 * Me.I1)

@@ -44,6 +44,21 @@ Namespace Tests
             Assert.AreEqual(2.0, curve(1).Y, 0.001)
         End Sub
 
+        ''' <summary>An electronic MCCB set to LSIG is drawn with its LSI tripping curves and settings block.</summary>
+        <TestMethod()> Public Sub MccbLsigDrawsItsLsiCurves()
+            Dim project As New ElectricalProject("Job LSIG", ElectricalStandard.IEC60364, "")
+            Dim circuit = Elements.Circuit.NewFeeder(project.PPCNode.GetSubPinakesRecursive()(0), project.ElectricalSettings, True)
+            Dim mccb = CType(circuit.OvercurrentMaterial.Settings, MCCBSettings)
+            mccb.ProtectionFunction = MCCBSettings.MCCBProtectionFunctions.LSI
+            Dim lsi = {mccb.GetUpperCurve(CharacteristicDevice.CurvesTypes.Tripping), mccb.GetLowerCurve(CharacteristicDevice.CurvesTypes.Tripping)}
+            Dim lsiBlock = mccb.SinglelineSettingsBlock
+            Assert.IsTrue(lsi(0).Count > 0 AndAlso lsi(1).Count > 0)
+            mccb.ProtectionFunction = MCCBSettings.MCCBProtectionFunctions.LSIG
+            Assert.AreEqual(String.Join(";", lsi(0)), String.Join(";", mccb.GetUpperCurve(CharacteristicDevice.CurvesTypes.Tripping)))
+            Assert.AreEqual(String.Join(";", lsi(1)), String.Join(";", mccb.GetLowerCurve(CharacteristicDevice.CurvesTypes.Tripping)))
+            Assert.AreEqual(lsiBlock, mccb.SinglelineSettingsBlock)
+        End Sub
+
         ''' <summary>The voltage drop totals of a board fed from an inverter's AC box start at that board.</summary>
         <TestMethod(), Timeout(60000)> Public Sub BoardFedFromAnACBoxTotalsItsVoltageDrop()
             Dim project As New ElectricalProject("Job AC box", ElectricalStandard.HD384, "")
