@@ -44,7 +44,7 @@ Namespace Enumerations
         EIBA_Tranceivers = 26
         EIBA_Various = 27
         LuminairesFluorescentGeneral = 101
-        PVModules = 201
+        PVModules = 20
         FireExtinguishers = 401
         FireHoses = 402
         Other = 999

@@ -38,6 +38,12 @@ Namespace Tests
             Assert.IsTrue(s.AnchorPoints.Single().Equals2D(New Point(2, 3, 0), 0.001))
         End Sub
 
+        ''' <summary>The symbols of the PV modules category hold no cooking appliance.</summary>
+        <TestMethod()> Public Sub PVModulesCategoryHoldsNoCookingAppliance()
+            Dim cooker = Symbols.SharedLib.SymbolGroups.First(Function(g) g.Type = Enumerations.SymbolCategory.Appliances_Cooking).Symbols(0)
+            Assert.IsFalse(Symbols.SharedLib.GetAllSymbolsByToolCollection(Enumerations.SymbolCategory.PVModules).Contains(cooker))
+        End Sub
+
         ''' <summary>The per-room symbols legend lists its floor's symbols under their room, and a click where it is drawn picks it.</summary>
         <TestMethod()> Public Sub RoomsLegendListsRoomsAndIsPickedWhereDrawn()
             Dim floor = PlanProject.Building.ActiveFloor
