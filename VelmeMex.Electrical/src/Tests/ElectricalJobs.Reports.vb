@@ -22,6 +22,19 @@ Namespace Tests
         End Sub
 
         ''' <summary>
+        ''' The inspection protocol of the older forms under ELOT 60364 goes on past its first
+        ''' blocks to the measurements 3.2-3.4, instruments, results and stamp.
+        ''' </summary>
+        <TestMethod()> Public Sub InspectionProtocolUnderELOT60364EndsWithItsStamp()
+            Dim project As New ElectricalProject("Job protocol", ElectricalStandard.IEC60364, "")
+            project.InspectionProtocol.AccordingToIndex = Installations.InspectionProtocol.Norm.ELOT60364
+            Dim doc As New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports("", Nothing))
+            doc.AddDefaultStylesForElectrical()
+            Dim report As New Installations.Reports.InspectionProtocol(doc, project)
+            Assert.AreEqual(8, report.Content.Elements.Count)
+        End Sub
+
+        ''' <summary>
         ''' The load lists by criticality and by source list only the circuits of the boards selected
         ''' for the reports: with none selected, each table keeps its title, header and total rows.
         ''' </summary>

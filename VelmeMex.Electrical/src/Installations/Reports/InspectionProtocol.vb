@@ -148,9 +148,8 @@ Namespace Installations.Reports
 					'Second Block of the page
 					Content.Add(KEHEMeasurements35())
 				Case Installations.InspectionProtocol.Norm.ELOT60364
-					' This norm stops here, so measurements, instruments, results, stamp and extra
-					' pages are never added. Norms not listed fall through to the common blocks.
-					Exit Sub
+					' This norm has no blocks of its own here and goes on to the common blocks, as
+					' norms not listed do.
 			End Select
 
 			Content.Add(BOTHMeasurements32_upto_34(PGPIN))
