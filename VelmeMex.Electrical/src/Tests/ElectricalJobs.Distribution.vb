@@ -34,6 +34,16 @@ Namespace Tests
             Assert.AreEqual(143.0, type.k)
         End Sub
 
+        ''' <summary>The BS 7671 conductor resistance table gives each library NYA cable, 1.5 to 630 mm², its own resistance.</summary>
+        <TestMethod()> Public Sub ConductorResistanceTableGivesTheLibraryCablesResistance()
+            Dim table = GroupingBS7671.Get_Appendix_Table_41()
+            Dim nya = Cables.SharedLib.GetAllCableTypes.First(Function(t) t.Designation = "NYA")
+            For Each c In nya.Cables1Cored
+                Dim i = Enumerable.Range(0, table.GetLength(1)).First(Function(k) table(0, k) = c.mm2)
+                Assert.AreEqual(c.Resistance, table(1, i), c.Form)
+            Next
+        End Sub
+
         ''' <summary>
         ''' A relay set to t1 = t2 = 1 s and t3 = 2 s is drawn with times that do not rise with current:
         ''' its upper curve's first stage takes 2 s, as stage 2 does.
