@@ -239,7 +239,7 @@ Public MustInherit Class IFCExporter
         ' Get a sketch 3D representation of the element
         Dim sketch3D As Sketch = element.GetSketch3D(dc.Document, False)
         ' If the element has no current sketch, the editing tools build one. If both give
-        ' Nothing, the loop over Figures throws NullReferenceException.
+        ' Nothing (a room has no 3D sketch), the product gets no figures.
         If sketch3D Is Nothing Then
             ' Element has not been updated
             sketch3D = tools.GetSketch3D(dc.Document, element, False)
@@ -259,12 +259,14 @@ Public MustInherit Class IFCExporter
         ' IFC type name.
         product.Layer = layer
 
-        For Each f As vdFigure In sketch3D.Figures
-            ' The figure's layer is replaced with the IFC type layer before it is added to the
-            ' product.
-            f.Layer = layer
-            product.Entities.Add(f)
-        Next
+        If sketch3D IsNot Nothing Then
+            For Each f As vdFigure In sketch3D.Figures
+                ' The figure's layer is replaced with the IFC type layer before it is added to the
+                ' product.
+                f.Layer = layer
+                product.Entities.Add(f)
+            Next
+        End If
 
         ' Add the properties
         AddElementProperties(element, product)
