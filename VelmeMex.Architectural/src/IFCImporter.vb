@@ -220,7 +220,7 @@ Public MustInherit Class IFCExporter
 
             ' FloorPlan elements are filtered out, so plans never reach the IFC file.
             Dim objects As List(Of Element) = currentFloor.FloorElements.Where(Function(e) TypeOf e IsNot FloorPlan).ToList
-            objects.AddRange(CType(project, IProjectWithBuilding).Building.Rooms)
+            objects.AddRange(currentFloor.GetAllRooms)
 
             For Each o As Element In objects
                 ' Each element is converted and placed under the storey of the floor being

@@ -106,6 +106,26 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub IfcExportOfTwoFloors_PutsEachRoomUnderItsOwnStorey()
+      AddRoom(New Geometry.Point(0, 0), name:="Kitchen")
+      AddFloor()
+      AddRoom(New Geometry.Point(0, 0), name:="Bedroom")
+      Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString & ".ifc")
+      Try
+        Assert.IsTrue(TestBed.Current.project.Export(file, VelmeMex.TSystem.IO.FileType.GetAllIfc.First))
+        ' Each storey line is followed by the product lines of that storey.
+        Dim storeys As New List(Of String)
+        For Each line In IO.File.ReadAllLines(file)
+          If line.StartsWith("STOREY" & vbTab) Then storeys.Add("")
+          If storeys.Any AndAlso (line.StartsWith("PRODUCT" & vbTab & "Kitchen" & vbTab) OrElse line.StartsWith("PRODUCT" & vbTab & "Bedroom" & vbTab)) Then storeys(storeys.Count - 1) &= line.Split(vbTab(0))(1)
+        Next
+        Assert.AreEqual("Kitchen|Bedroom", String.Join("|", storeys))
+      Finally
+        IO.File.Delete(file)
+      End Try
+    End Sub
+
+    <TestMethod>
     Public Sub SlabToolset_WithoutGlazedOpeningTypes_IsBuilt()
       For Each o In bld.OpeningTypes.Where(Function(t) t.HasGlassPane).ToList
         bld.OpeningTypes.Remove(o)
