@@ -174,6 +174,14 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub CompositeWallSettings_OpenOnANewBuildingWithItsPreview()
+      Using frm As New UI.frmCompositeWallSettings(bld)
+        frm.Show()
+        Assert.IsTrue(frm.vd.ActiveDocument.Model.Entities.Count > 0)
+      End Using
+    End Sub
+
+    <TestMethod>
     Public Sub EnvelopeTab_AddsAConstructionTypeToTheProject()
       Dim count = bld.ConstructionTypes.Count
       VelmeMex.Tests.Abbreviations.ClickRibbonTab("TabBuildingEnvelope")

@@ -14,6 +14,7 @@ Public Class frmCompositeWallSettings
         Me.building = building
         LocalizeControls()
         changeByCode = True
+        building.ToolSettings.CompositeWallSettings.Initialize(building)
         UpdateControls(building.ToolSettings.CompositeWallSettings)
         changeByCode = False
         AddHandlers()
