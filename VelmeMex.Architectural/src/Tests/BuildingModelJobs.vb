@@ -182,6 +182,18 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub CompositeWallSettings_KeepTheChosenColumnConstructionType()
+      Dim s = bld.ToolSettings.CompositeWallSettings
+      Using frm As New UI.frmCompositeWallSettings(bld)
+        Dim other = bld.ConstructionTypes.First(Function(c) c IsNot s.LeftColumnConstructionType.Obj)
+        frm.ComboLeftColumnConstructionType.SelectedItem = other
+        ' The right column is the same as the left one unless told otherwise.
+        Assert.AreSame(other, s.LeftColumnConstructionType.Obj)
+        Assert.AreSame(other, s.RightColumnConstructionType.Obj)
+      End Using
+    End Sub
+
+    <TestMethod>
     Public Sub EnvelopeTab_AddsAConstructionTypeToTheProject()
       Dim count = bld.ConstructionTypes.Count
       VelmeMex.Tests.Abbreviations.ClickRibbonTab("TabBuildingEnvelope")

@@ -168,6 +168,7 @@ Public Class frmCompositeWallSettings
     End Property
 
     Private Sub AddWallHandlers()
+        h(ComboWallConstructionType, s.WallConstructionType)
         h(CheckTop, s.AddWallTopThermalBridge,
             Sub()
                 If String.IsNullOrWhiteSpace(s.TopThermalBridgeCode.Value) Then SelectThermalBridge(TextCodeTop, nmPsiTop)
@@ -199,6 +200,9 @@ Public Class frmCompositeWallSettings
     End Sub
 
     Private Sub AddLeftColumnHandlers()
+        h(ComboLeftColumnConstructionType, s.LeftColumnConstructionType, Sub()
+                                                                             If Me.CheckRightColumnSameAsLeft.Checked Then Me.ComboRightColumnConstructionType.SelectedItem = Me.ComboLeftColumnConstructionType.SelectedItem
+                                                                         End Sub)
         h(nmLeftColumnWidth, s.LeftColumnWidth, Sub()
                                                     If Me.CheckRightColumnSameAsLeft.Checked Then Me.nmRightColumnWidth.Value = Me.nmLeftColumnWidth.Value
                                                 End Sub)
@@ -216,6 +220,7 @@ Public Class frmCompositeWallSettings
     End Sub
 
     Private Sub AddRightColumnHandlers()
+        h(ComboRightColumnConstructionType, s.RightColumnConstructionType)
         h(nmRightColumnWidth, s.RightColumnWidth)
         h(CheckRightColumnSameAsLeft, s.RightColumnSameAsLeft)
         h(CheckAddRightColumnThermalBridge, s.AddRightColumnThermalBridge,
@@ -228,6 +233,7 @@ Public Class frmCompositeWallSettings
 
 
     Private Sub AddBeamHandlers()
+        h(ComboBeamConstructionType, s.BeamConstructionType)
         h(nmBeamHeight, s.BeamHeight)
         h(CheckAddBeamThermalBridge, s.AddBeamThermalBridge,
           Sub()
@@ -259,6 +265,14 @@ Public Class frmCompositeWallSettings
                                       If extraAction IsNot Nothing Then extraAction()
                                       Resketch()
                                   End Sub
+    End Sub
+
+    Private Sub h(c As ComboBox, v As DataTypes.ObjectReference, Optional extraAction As Action = Nothing)
+        AddHandler c.SelectedIndexChanged, Sub(s As Object, e As EventArgs)
+                                               v.Obj = c.SelectedItem
+                                               If extraAction IsNot Nothing Then extraAction()
+                                               Resketch()
+                                           End Sub
     End Sub
 
 
