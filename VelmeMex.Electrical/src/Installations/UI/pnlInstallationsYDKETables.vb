@@ -165,8 +165,8 @@ Public Class pnlInstallationsYDKETables
                 For Each YDKEMaterialTemp As YDKE_Material In _project.YDKE.Materials
                     Dim lAlreadyInLibrary As Boolean = False
                     For Each YDKEMaterialLibrary In YDKEMaterialsLibrary.Materials
-                        ' Matching uses reference identity (Is), not field values.
-                        If YDKEMaterialLibrary Is YDKEMaterialTemp Then lAlreadyInLibrary = True : Exit For
+                        ' Matching uses the materials' = operator, which compares Name.
+                        If YDKEMaterialLibrary = YDKEMaterialTemp Then lAlreadyInLibrary = True : Exit For
                     Next
                     If lAlreadyInLibrary Then
                         iYDKEMaterialsAlreadyExist += 1
@@ -240,10 +240,10 @@ Public Class pnlInstallationsYDKETables
                 Dim iYDKEPersonnelAlreadyExist = 0
                 For Each YDKEPersonTemp As YDKE_Employee In _project.YDKE.Personnel
                     Dim lAlreadyInLibrary As Boolean = False
-                    ' Like the materials export, this matches by reference and saves even when
-                    ' nothing was added.
+                    ' Like the materials export, this matches with the = operator (Name, Batmida and
+                    ' License) and saves even when nothing was added.
                     For Each YDKEPersonLibrary In YDKEPersonnelLibrary.Personnel
-                        If YDKEPersonLibrary Is YDKEPersonTemp Then lAlreadyInLibrary = True : Exit For
+                        If YDKEPersonLibrary = YDKEPersonTemp Then lAlreadyInLibrary = True : Exit For
                     Next
                     If lAlreadyInLibrary Then
                         iYDKEPersonnelAlreadyExist += 1
