@@ -105,7 +105,7 @@ Public Class Metrel_TXT_FileReader
         ElseIf s.ToUpper.Contains("ΣΥΝΕΧΕΙΑ:") Then
             mb.GroupType = Elements.Measurement.Types.Continuity
             mb.Measurements.Add(New Measurement("R", GetValue(s, "R:", "Ohm"), "Ohm"))
-            mb.Measurements.Add(New Measurement("Im", GetValue(s, "R", "mA"), "mA"))
+            mb.Measurements.Add(New Measurement("Im", GetValue(s, "Im:", "mA"), "mA"))
             'ΜΟΝΩΣΗ
         ElseIf s.Contains("ΜΟΝΩΣΗ:") Or s.Contains("R ISO") Then
             x = GetValue(s, "R:", "MOhm")

@@ -187,6 +187,15 @@ Namespace Tests
             Assert.AreEqual(21.0, group.Measurements.Single(Function(m) m.Symbol = "I").Value, 0.001)
         End Sub
 
+        ''' <summary>A Metrel continuity block gives its resistance and its test current.</summary>
+        <TestMethod()> Public Sub MetrelContinuityBlockGivesItsTestCurrent()
+            Dim file = IO.Path.GetTempFileName()
+            IO.File.WriteAllText(file, String.Join(vbCrLf, "OBJECT 1/L1/C1", "01.02.2024 10:00", "ΣΥΝΕΧΕΙΑ:", "R: 0,12 Ohm", "Im: 210 mA", ""))
+            Dim group = Instruments.Metrel_TXT_FileReader.GetMeasurements(file).MeasurementGroups.Single
+            IO.File.Delete(file)
+            Assert.AreEqual("R=0.12, Im=210", String.Join(", ", group.Measurements.Select(Function(m) FormattableString.Invariant($"{m.Symbol}={m.Value}"))))
+        End Sub
+
         ''' <summary>The readings of a loaded instrument file reach the circuit a group names.</summary>
         <TestMethod()> Public Sub LoadedReadingsReachTheCircuitTheyName()
             Dim project As New ElectricalProject("Job readings", ElectricalStandard.IEC60364, "")
