@@ -34,7 +34,7 @@ Public Class SymbolExporter
     End Sub
 
     Public Sub Export()
-        Dim s As New Symbols
+        Dim s = Symbols.SharedLib
         Dim l = New SymbolsLibrary
 
         For Each cat In s.SymbolCategories
@@ -53,7 +53,7 @@ Public Class SymbolExporter
             Next
         Next
 
-        l.SaveAs("c:\temp\symbols.lib")
+        l.SaveAs(IO.Path.Combine(IO.Path.GetTempPath, "symbols.lib"))
 
     End Sub
 
@@ -113,9 +113,10 @@ Public Class SymbolExporter
     End Function
 
     Public Sub Verify()
-        Dim symbolSet As New Symbols
+        Dim symbolSet = Symbols.SharedLib
         Dim counts = symbolSet.Symbols.Count
-        Dim l = New SymbolsLibrary
+        Dim l = New SymbolsLibrary With {.Filename = IO.Path.Combine(IO.Path.GetTempPath, "symbols.lib")}
+        SymbolsLibrary.Open(l)
         ' Only symbols inside subfolders are counted, which is the only level where Export places
         ' symbols.
         Dim symbolCount = l.Folders.SelectMany(Function(f) f.Subfolders).SelectMany(Function(s) DirectCast(s, SymbolFolder).Symbols).ToList.Count

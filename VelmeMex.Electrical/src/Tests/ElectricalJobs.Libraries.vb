@@ -28,6 +28,13 @@ Namespace Tests
             Assert.AreEqual(1, New YDKEPersonnel().Personnel.Where(Function(p) p.Name = name).Count)
         End Sub
 
+        ''' <summary>The symbol exporter: Verify after Export finds the symbol set's symbols in the exported library.</summary>
+        <TestMethod()> Public Sub ExportedSymbolLibraryPassesVerify()
+            Dim exporter As New SymbolExporter
+            exporter.Export()
+            exporter.Verify()
+        End Sub
+
     End Class
 
 End Namespace
