@@ -35,6 +35,28 @@ Namespace Tests
             exporter.Verify()
         End Sub
 
+        ''' <summary>Libraries -> Circuits: Add on a user feeder, with a material confirmed in the selection dialog, adds the material to the feeder.</summary>
+        <TestMethod()> Public Sub CircuitsLibraryAddsTheChosenMaterial()
+            Using pnl As New Libraries.UI.pnlLibCircuits, f As New Form, timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                f.Controls.Add(pnl) : f.Show()
+                Dim category = pnl.MyTree.Nodes(1).Nodes.Cast(Of TreeNode).SelectMany(Function(v) v.Nodes.Cast(Of TreeNode)).First.Tag
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(category, pnl.MyTree.Nodes)
+                pnl.Action("addfeeder")
+                Dim feeder = DirectCast(pnl.MyTree.SelectedNode.Tag, Feeder)
+                Dim count = feeder.MaterialGUIDs.Count
+                ' Picks the dialog's first material and answers OK.
+                AddHandler timer.Tick, Sub()
+                                           Dim dlg = System.Windows.Forms.Application.OpenForms.OfType(Of UI.frmLibSelectMaterial).FirstOrDefault(Function(d) d.Visible)
+                                           If dlg Is Nothing Then Exit Sub
+                                           dlg.MyTree.SelectedNode = dlg.MyTree.Nodes(0).Nodes(0)
+                                           dlg.OK_Button.PerformClick()
+                                       End Sub
+                timer.Start()
+                pnl.BtnAdd.PerformClick()
+                Assert.AreEqual(count + 1, feeder.MaterialGUIDs.Count)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace

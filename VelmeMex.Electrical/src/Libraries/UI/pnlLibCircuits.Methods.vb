@@ -408,6 +408,7 @@ Partial Public Class pnlLibCircuits
         If _frmLSM Is Nothing Then _frmLSM = New VelmeMex.Electrical.UI.frmLibSelectMaterial
         If _frmLSM.ShowDialog(Material.Manufacturers.Neutral, Nothing, Material.ApplicationsField.Undefined, True, False, Nothing, MaterialCategory.SelectionModes.DirectlyUsedForCircuits) = Windows.Forms.DialogResult.OK Then
             Dim CommNewMat As Command = New Command(UndoableChange.AddToList(_frmLSM.Material.guid.ToString, ActiveFeeder.MaterialGUIDs, Nothing, "", -1), "", AddressOf Me.LoadTreeAndSelect, ActiveFeeder)
+            CommNewMat.Execute(False)
             RaiseEvent DataChanged(CommNewMat, Me)
             _Controls.SetDatasource(ActiveFeeder, "Feeders")
             _xGridDetails.Datasource = ActiveFeeder.GetMaterials
