@@ -794,9 +794,7 @@ Public Class PipingSystem
 
             If fam Is Nothing Then
                 Dim pfF = GetPipeFittingsFilter(fitType)
-                Dim pipeFittingsFamilies = pipeAccessoriesLib.FindAccessories(Products.PipeAccessoryTable.PrimaryFunction.None, Products.PipeAccessoryTable.ModeOfOperation.None, Products.PipeAccessoryTable.AccessoryMaterial.None, Products.PipeAccessoryTable.NoOfWaysAndShape.None,
-                                                                             Products.PipeAccessoryTable.OperationHandleShape.None, Products.PipeAccessoryTable.ColorOfHandle.None,
-                                                                             Products.ModelConnection.Connections.None, Products.ModelConnection.ThreadStandard.None, Products.ModelConnection.TypeOfThread.None, Products.ModelConnection.Connections.None, Products.ModelConnection.ThreadStandard.None, Products.ModelConnection.TypeOfThread.None)
+                Dim pipeFittingsFamilies = pipeAccessoriesLib.FindAccessories(pfF)
 
                 retVal.AddRange(pipeFittingsFamilies)
             ElseIf Not retVal.Contains(fam) Then

@@ -100,6 +100,30 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         Assert.AreEqual(ModelConnection.Directions.Outlet, cross.Modeler.GetConnectionPort(ModelConnection.Directions.Outlet).FlowDirection)
     End Sub
 
+    ''' <summary>
+    ''' For a fitting type with no family of its own, the library's families are searched with the
+    ''' system's filter for that type.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub CompatibleFamiliesOfAnUnassignedTypeAreTheFittingsOfItsFilter()
+        Dim ps = New PipingSystem(PipingSystem.Types.CopperPipe_Soldered)
+        Dim f = ps.GetPipeFittingsFilter(PipingSystem.FittingTypes.Coupling)
+        Dim couplings As New PipeAccessoryTable("Couplings", f.FitFunction, f.NoOfWays) With {.Connection1 = f.ConnectionType1, .Connection2 = f.ConnectionType2, .ThreadType1 = f.ThreadType1, .ThreadType2 = f.ThreadType2}
+        If f.Materials IsNot Nothing AndAlso f.Materials.Length > 0 Then couplings.Material = f.Materials(0)
+        Dim valves As New PipeAccessoryTable("Ball valves", PipeAccessoryTable.PrimaryFunction.BallValve)
+        Dim [lib] = CType(VelmeMex.Products.Manager.Instance.GetCachedLibrary(VelmeMex.Products.Categories.PipeAccessories, VelmeMex.Libraries.LibraryType.StandardComponent, New VelmeMex.Units), PipeAccessoriesLibrary)
+        [lib].Tables.Add(couplings)
+        [lib].Tables.Add(valves)
+        Try
+            Dim found = ps.GetCombatibleFamilies({PipingSystem.FittingTypes.Coupling}, New VelmeMex.Units)
+            Assert.IsTrue(found.Contains(couplings))
+            Assert.IsFalse(found.Contains(valves))
+        Finally
+            [lib].Tables.Remove(couplings)
+            [lib].Tables.Remove(valves)
+        End Try
+    End Sub
+
 
 End Class
 End Namespace
