@@ -516,7 +516,7 @@ Public Class PumpModel
     Get
       ' For L0 = 180 the outlet line runs from y = 0.09 to y = 0.27.
       Dim connectionLine As New VelmeMex.Geometry.Line(New VelmeMex.Geometry.Point(0, DIM_L0 / 2000, 0), New VelmeMex.Geometry.Point(0, 1.5 * DIM_L0 / 1000, 0))
-      Return New ConnectionPort(connectionLine, Port1, ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.CirculatorPump, color:=System.Drawing.Color.Red, name:=$"{Name}-Outlet")
+      Return New ConnectionPort(connectionLine, If(PumpTable.Type = PumpTable.Types.FirePump, Port2, Port1), ModelConnection.Directions.Outlet, ConnectionPort.ConnectionTypes.CirculatorPump, color:=System.Drawing.Color.Red, name:=$"{Name}-Outlet")
     End Get
   End Property
 #Region "Dimensions and Weigt"

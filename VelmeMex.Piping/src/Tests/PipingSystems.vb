@@ -124,6 +124,13 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         End Try
     End Sub
 
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub FirePumpOutletCarriesTheDischargePort()
+        Dim pump As New PumpModel(1, "Fire pump", New PumpTable("Fire pumps", PumpTable.Types.FirePump))
+        Assert.AreSame(pump.Port1, pump.ConnectionPortInlet.ModelConnection)
+        Assert.AreSame(pump.Port2, pump.ConnectionPortOutlet.ModelConnection)
+    End Sub
+
 
 End Class
 End Namespace
