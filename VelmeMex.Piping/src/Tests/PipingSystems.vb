@@ -131,6 +131,23 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         Assert.AreSame(pump.Port2, pump.ConnectionPortOutlet.ModelConnection)
     End Sub
 
+    ''' <summary>
+    ''' In assembly view every part is lowered by L8; the upper nut of a ball valve without a third
+    ''' nut (L12 = 0) keeps its shape and turn.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub BallValveUpperNutInAssemblyViewIsOnlyLowered()
+        Dim doc As New VectorDraw.Professional.vdObjects.vdDocument()
+        Dim sketch = Function(assembly As Boolean) Products.Sketches.PipeAccessorySketches.SpareParts_BallValve_MaleFemale_NonSymetricalBody(doc, New ModelConnection, New ModelConnection,
+            PipeAccessoryTable.ColorOfHandle.None, PipeAccessoryTable.OperationHandleShape.None, 60, 50, 20, 30, 8, 30, 10, 8, 12, 28, 40, 60, 0, 0, 34, 8, System.Drawing.Color.Gray, assembly)
+        Dim plain = sketch(False)(1).BoundingBox
+        Dim assembled = sketch(True)(1).BoundingBox
+        Assert.AreEqual(plain.Min.y - 12, assembled.Min.y, 0.000001)
+        Assert.AreEqual(plain.Max.y - 12, assembled.Max.y, 0.000001)
+        Assert.AreEqual(plain.Min.z, assembled.Min.z, 0.000001)
+        Assert.AreEqual(plain.Max.z, assembled.Max.z, 0.000001)
+    End Sub
+
 
 End Class
 End Namespace

@@ -311,7 +311,7 @@ Namespace Products.Sketches
                 ' vertical offsets in assembly view are lowered by L8 to match.
                 If (lAssemblyView) Then
                     matrxExternal = New Matrix()
-                    matrxExternal.RotateXMatrix(System.Math.PI / 2)
+                    matrxExternal.RotateXMatrix(-System.Math.PI / 2)
                     matrxExternal.TranslateMatrix(0, L0 - L6 - L8, 0)
 
                     matrxExternal2 = New Matrix()
