@@ -36,5 +36,32 @@ Namespace Tests
         Assert.AreEqual(newelevation, man.Elevation)
     End Sub
 
+    ''' <summary>
+    ''' Changing the model keeps each circuit's accessories: the return block of a 4-way manifold
+    ''' (lists 4..7) becomes lists 6..9 of the 6-way one.
+    ''' </summary>
+    <TestMethod>
+    Public Sub ChangingTheModelKeepsTheReturnBlocksAccessories()
+        Dim manifolds As New Products.ManifoldTable("Apartment manifold", Products.TypeOfManifold.ApartmentManifold)
+        Dim m1 As New Products.ManifoldModel(1, "4 ways", manifolds) With {.Ports = 4}
+        Dim m2 As New Products.ManifoldModel(2, "6 ways", manifolds) With {.Ports = 6}
+        Dim man As New Manifold() With {.ModelTable = manifolds}
+        Dim old = man.SecondaryAccessoryLists
+        Assert.AreEqual(8, old.Length)
+        Dim cmd As New VelmeMex.Undo.Command(New List(Of VelmeMex.Undo.UndoableChange) From {New VelmeMex.Undo.UndoableChange(man, "Model", m2, m1)})
+        Call New TestManifoldTool().PrefilterCommand(cmd)
+        For i = 0 To 3
+            Assert.AreSame(old(i), man.RawSecondaryAccessoryLists(i))
+            Assert.AreSame(old(4 + i), man.RawSecondaryAccessoryLists(6 + i))
+        Next
+    End Sub
+
+    Private Class TestManifoldTool
+        Inherits Tools.ManifoldTool
+        Protected Overrides Function GetPipeTool() As Tools.PipeTool
+            Return Nothing
+        End Function
+    End Class
+
 End Class
 End Namespace

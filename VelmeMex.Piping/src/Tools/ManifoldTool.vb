@@ -959,7 +959,7 @@ Public MustInherit Class ManifoldTool
     ''' both the old and new values must be ManifoldModel instances. The raw list ends up 2 ×
     ''' m2.Ports long: the first half is for the first block and the second half for the second
     ''' block. Example with m1.Ports = 4 and m2.Ports = 6: the first half takes entries 0..3 plus
-    ''' two empty collections, and the second half takes entries CInt(4/2)+1+i = 3..6 plus two empty
+    ''' two empty collections, and the second half takes entries 4+i = 4..7 plus two empty
     ''' collections.
     ''' </summary>
     Public Sub PrefilterCommand(ByVal cmd As Command) Implements ITool.PrefilterCommand
@@ -977,12 +977,11 @@ Public MustInherit Class ManifoldTool
                     Dim second As New List(Of ElementAccessories.PipeAccessoryCollection)
 
                     ' Ports at or beyond the old count have no existing accessories, so they get
-                    ' fresh empty collections. Integer division is not used here: CInt rounds to
-                    ' even, so with 5 old ports the offset is CInt(2.5) + 1 = 3.
+                    ' fresh empty collections. The old second block starts at m1.Ports.
                     For i = 0 To m2.Ports - 1
                         If i < m1.Ports Then
                             first.Add(man.SecondaryAccessoryLists(i))
-                            second.Add(man.SecondaryAccessoryLists(CInt(m1.Ports / 2) + 1 + i))
+                            second.Add(man.SecondaryAccessoryLists(m1.Ports + i))
                         Else
                             first.Add(New ElementAccessories.PipeAccessoryCollection)
                             second.Add(New ElementAccessories.PipeAccessoryCollection)
