@@ -29,7 +29,7 @@ namespace VelmeMex.SourceCode
             Name = GetRepoName();
         }
 
-        public string ConfigFile => Path.Combine(RootFolder, ".git\\config");
+        public string ConfigFile => Path.Combine(RootFolder, ".git", "config");
 
         /// <summary>
         /// Get instance from the folder containing the executing assembly (dll or exe)
@@ -89,7 +89,7 @@ namespace VelmeMex.SourceCode
             return descriptions.GetBetween("/", ".git");
         }
 
-        public DirectoryInfo LibrariesFolder => new DirectoryInfo(Path.Combine(RootFolder, @"SharedResources\Libraries\language_neutral"));
+        public DirectoryInfo LibrariesFolder => new DirectoryInfo(Path.Combine(RootFolder, "SharedResources", "Libraries", "language_neutral"));
 
         /// <summary>
         /// Get library xml and lib files
