@@ -125,7 +125,8 @@ namespace VelmeMex.SourceCode
         /// <returns>All GUIDs in all branch projects are unique</returns>
         public bool CheckProjectGuidUniqueness()
         {
-            var branchProjects = GetAllReferencedProjects();
+            // A project shared by several solutions is counted once.
+            var branchProjects = GetAllReferencedProjects().GroupBy(p => p.Filename).Select(g => g.First()).ToList();
             List<string> allProjectGuids = branchProjects.Select(p => p.Guid).Distinct().ToList();
             return branchProjects.Count == allProjectGuids.Count;
         }

@@ -83,5 +83,20 @@ namespace VelmeMex.SourceCode.Tests
                 .Select(g => g.Key)
                 .ToList();
         }
+
+        [TestMethod]
+        public void CheckProjectGuidUniqueness_CountsAProjectOfTwoSolutionsOnce()
+        {
+            string root = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString());
+            Directory.CreateDirectory(Path.Combine(root, ".git"));
+            File.WriteAllText(Path.Combine(root, ".git", "config"), "\turl = https://example.org/team/Repo.git\n");
+            File.WriteAllText(Path.Combine(root, "Shared.csproj"), "<Project><PropertyGroup><ProjectGuid>{6F1C2B4A-0D3E-4C5B-9A7F-1E2D3C4B5A69}</ProjectGuid></PropertyGroup></Project>");
+            string solution = "Project(\"{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}\") = \"Shared\", \"Shared.csproj\", \"{6F1C2B4A-0D3E-4C5B-9A7F-1E2D3C4B5A69}\"\nEndProject\n";
+            File.WriteAllText(Path.Combine(root, "A.sln"), solution);
+            File.WriteAllText(Path.Combine(root, "B.sln"), solution);
+
+            Assert.IsTrue(new GitRepository(root).CheckProjectGuidUniqueness());
+            Directory.Delete(root, true);
+        }
     }
 }
