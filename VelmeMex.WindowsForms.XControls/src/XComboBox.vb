@@ -152,8 +152,11 @@ Public Class XComboBox
         ' The flag makes the change handlers ignore the events that this programmatic selection
         ' raises.
         _SelfUpdate = True
-        SetSelectedItem(_ComboBox, val)
-        _SelfUpdate = False
+        Try
+            SetSelectedItem(_ComboBox, val)
+        Finally
+            _SelfUpdate = False
+        End Try
     End Sub
 
 
