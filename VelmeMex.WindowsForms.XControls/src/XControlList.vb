@@ -243,7 +243,10 @@ Public Class XControlList
         ' has been loaded yet.
         If (_Translations Is Nothing OrElse _Translations.Count = 0) AndAlso _resourceManager Is Nothing Then
             _resourceManager = EmbeddedResources.GetResourceManager(_callingAssembly, _ResourceBaseName, _CurrentLanguage)
-
+            ' The wrappers were built before it was loaded, so its strings reach them through the
+            ' translations they share.
+            _Translations(_CurrentLanguage.ToLowerInvariant) = _resourceManager.GetResourceSet(Globalization.CultureInfo.InvariantCulture, True, True).
+                Cast(Of DictionaryEntry).Where(Function(d) TypeOf d.Value Is String).ToDictionary(Function(d) CStr(d.Key), Function(d) CStr(d.Value))
         End If
         For Each c As XControl In _Controls
             ' Controls always receive the language in lower case, matching how translation keys
