@@ -1632,6 +1632,7 @@ Public Class pnlLibWeatherFiles
             Dim img As System.Drawing.Image = Imaging.Utils.GetImage(diag.FileName)
 
             Dim Cmd As Command = New Command(New UndoableChange(activeCountry, "IconBitmap", img, activeCountry.IconBitmap, CType(Me._Controls.GetControl(Me.picCountryIcon), IControl), ""), "", AddressOf LoadMyTree, MyTree.SelectedNode.Parent)
+            Cmd.Execute(False)
 
             RaiseEvent DataChanged(Cmd, sender)
 
