@@ -174,7 +174,7 @@ Public Class RTFConverter
                 Case List.NumberingStyles.Bullets
                     btext = "\bullet"
                 Case List.NumberingStyles.GreekLowerCaseLetters
-                    btext = GreekLowerCaseCharacters(counter) & "."
+                    btext = ToRTF(GreekLowerCaseCharacters(counter - 1)) & "."
                 Case List.NumberingStyles.Numbers
                     btext = counter.ToString & ". "
             End Select

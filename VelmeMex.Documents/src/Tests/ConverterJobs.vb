@@ -95,6 +95,19 @@ Namespace Tests
         IO.File.Delete(file)
     End Sub
 
+    ''' <summary>A list numbered with Greek letters starts at α, written as an RTF escape.</summary>
+    <TestMethod()> Public Sub GreekLetteredListStartsAtAlpha()
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Add(New List(doc.PlainStyle, New Collections.Generic.List(Of String) From {"one", "two"}, List.NumberingStyles.GreekLowerCaseLetters))
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".rtf")
+        Dim converter As New RTFConverter(False)
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+        StringAssert.Contains(IO.File.ReadAllText(file), RTFConverter.ToRTF("α") & ".\tab one")
+        IO.File.Delete(file)
+    End Sub
+
     <TestMethod()> Public Sub HtmlBecomesElements()
         Dim doc As New Document("test", Template.Reports("", Nothing))
         Dim elements = New HTMLParser(doc).ParseHtml("<h2>Heating</h2><p>Load <b>Q = 1,45 kW</b></p><page></page>").ToList()
