@@ -758,7 +758,7 @@ Public Class Table : Inherits Element : Implements IVerifiable
 
         Dim extraWidthPerColumn As Double = 0
         If colsToBeRemoved.Count > 0 Then
-            extraWidthPerColumn = totalWidth / colsToBeRemoved.Count
+            extraWidthPerColumn = totalWidth / (ColumnWidths.Count - colsToBeRemoved.Count)
             ' Walks from the end so that RemoveAt does not shift indices still to be visited.
             For i As Integer = ColumnWidths.Count - 1 To 0 Step -1
                 ColumnWidths(i) += extraWidthPerColumn

@@ -61,5 +61,21 @@ Namespace Tests
 
     End Sub
 
+    ''' <summary>
+    ''' Removing an empty column hands its width to the columns left, so the table keeps its width.
+    ''' </summary>
+    <TestMethod()> Public Sub RemovedEmptyColumnKeepsTheTableWidth()
+
+        Dim tbl As New Table(10, New Single() {20, 20, 30, 30})
+        tbl.AddCells({"#", "A", "B", "C"})
+        tbl.AddCells({"1", "2", "0", "4"})
+        tbl.RemoveEmptyColumns(1, 1)
+
+        Assert.AreEqual(3, tbl.ColumnWidths.Count)
+        Assert.AreEqual(10, tbl.ColumnWidths.Sum(), 0.001)
+        Assert.AreEqual(4, tbl.ColumnWidths(2), 0.001)
+
+    End Sub
+
 End Class
 End Namespace
