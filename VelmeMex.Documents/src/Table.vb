@@ -737,7 +737,7 @@ Public Class Table : Inherits Element : Implements IVerifiable
                         modifiedSpan(rowCell) -= 1
                         ' Removed width is only summed on row 0, so each removed column counts
                         ' once.
-                        If Rows.IndexOf(r) = 0 Then totalWidth += ColumnWidths(r.Cells.IndexOf(rowCell))
+                        If Rows.IndexOf(r) = 0 Then totalWidth += ColumnWidths(colindex)
                     End If
                 Next
 

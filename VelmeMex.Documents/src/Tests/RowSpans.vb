@@ -77,5 +77,20 @@ Namespace Tests
 
     End Sub
 
+    ''' <summary>
+    ''' The same under a first row spanning every column, as the pipe accessories' details tables have.
+    ''' </summary>
+    <TestMethod()> Public Sub RemovedEmptyColumnUnderASpanningHeaderKeepsTheTableWidth()
+
+        Dim tbl As New Table(10, New Single() {20, 20, 30, 30})
+        tbl.AddCell("Details", Nothing, Nothing, Style.HorizontalAlignments.Undefined, Style.VerticalAlignments.Top, 4)
+        tbl.AddCells({"1", "2", "0", "4"})
+        tbl.RemoveEmptyColumns(1, 1)
+
+        Assert.AreEqual(10, tbl.ColumnWidths.Sum(), 0.001)
+        Assert.AreEqual(4, tbl.ColumnWidths(2), 0.001)
+
+    End Sub
+
 End Class
 End Namespace
