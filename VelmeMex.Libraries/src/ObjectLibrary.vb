@@ -275,9 +275,15 @@ Partial Public MustInherit Class ObjectLibrary
     End Property
 
     ''' <summary>
-    ''' Returns True when the semaphore opens for writing and the application name is written. If
-    ''' opening fails, UsedByApplication gets the first line of the file ("Unknown application" if
-    ''' it cannot be read) and the result is False. The file is closed before returning.
+    ''' The semaphore files this program holds, one per library type, open until the program ends.
+    ''' </summary>
+    Private Shared ReadOnly _Semaphores As New Dictionary(Of Type, FileStream)
+
+    ''' <summary>
+    ''' Returns True when the semaphore opens for writing and the application name is written; the
+    ''' file then stays open, so another instance cannot open it for writing. If opening fails,
+    ''' UsedByApplication gets the first line of the file ("Unknown application" if it cannot be
+    ''' read) and the result is False.
     ''' </summary>
     Protected Shared Function MarkInUse(ByVal t As Type, ByRef UsedByApplication As String) As Boolean
         MarkInUse = True
@@ -294,15 +300,16 @@ Partial Public MustInherit Class ObjectLibrary
             Try
                 w = New StreamWriter(FSem)
                 w.WriteLine(Application.Current.Name)
+                w.Flush()
             Catch ex As Exception
                 MarkInUse = False
             Finally
-                If w IsNot Nothing Then
+                If w IsNot Nothing AndAlso Not MarkInUse Then
                     w.Close()
                 End If
             End Try
 
-            FSem.Close()
+            If MarkInUse Then _Semaphores(t) = FSem Else FSem.Close()
         Else
             Dim FSem2 As FileStream = Nothing
             Dim FRead As StreamReader = Nothing

@@ -76,6 +76,9 @@ Public Class LibraryFilesTests
         End Function
         Protected Overrides Sub SaveDependenciesSchemaVersion()
         End Sub
+        Public Shared Function TryMarkInUse(ByRef usedBy As String) As Boolean
+            Return MarkInUse(GetType(NotesLibrary), usedBy)
+        End Function
     End Class
 
     ''' <summary>
@@ -109,6 +112,18 @@ Public Class LibraryFilesTests
         Assert.AreEqual("Solid brick", materials(1).Name)
         Assert.AreEqual(0.81, materials(1).Conductivity, 0.0000001)
         Assert.AreEqual(1800, materials(1).Density, 0.0000001)
+    End Sub
+
+    ''' <summary>
+    ''' Once a library type is marked in use, a second mark (another instance) is refused and told who holds it.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub SecondMarkInUseIsRefused()
+        Applications.Application.SetInstance(New TestApplication())
+        Dim usedBy As String = ""
+        Assert.IsTrue(NotesLibrary.TryMarkInUse(usedBy))
+        Assert.IsFalse(NotesLibrary.TryMarkInUse(usedBy))
+        Assert.AreEqual("LibrariesTests", usedBy)
     End Sub
 
 End Class
