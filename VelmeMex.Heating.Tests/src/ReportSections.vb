@@ -24,6 +24,18 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         Assert.IsTrue(report.Content.Elements.OfType(Of VelmeMex.Documents.Table).Count >= 6)
     End Sub
 
+    ''' <summary>A boiler's row of the models table puts its dimensions under the dimension headings and its power under thermal power.</summary>
+    <TestMethod()> Public Sub HeatingBoilersList_ModelsUnderTheirHeadings()
+        Dim family As New VelmeMex.Heating.Products.HeatBoilerTable
+        family.Models.Add(New VelmeMex.Heating.Products.HeatBoilerModel With {.Name = "B24", .Qmin = 8, .Qmax = 24, .Height = 700, .Length = 400, .Depth = 300})
+        Dim report As New VelmeMex.Heating.Products.Reports.HeatingBoilersList(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), {family})
+        report.FillContent()
+        Dim texts = report.Content.Elements.OfType(Of VelmeMex.Documents.Table).Last.Cells.Select(Function(c) c.ToString).ToList
+        ' Height is the third of ten columns, thermal power the last; the data row is the third row.
+        Assert.AreEqual((700).ToString("N0"), texts(22))
+        Assert.AreEqual($"{8:N2} - {24:N2}", texts(29))
+    End Sub
+
     ''' <summary>A manifold's table of hydronic circuits holds its fifteen columns: the pressure-drop heading spans the last five.</summary>
     <TestMethod()> Public Sub OnePipeCircuits_ManifoldTableHasFifteenColumns()
         Dim report As New VelmeMex.Heating.Reports.OnePipeCircuits(New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports()), prjh)

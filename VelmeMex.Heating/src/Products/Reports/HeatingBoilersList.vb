@@ -171,14 +171,14 @@ Public Class HeatingBoilersList
                     Units.GetPropertyUnitTexts(Family.Models(0), True)
                 .AddCells({"",
                            "",
-                           UnitTexts("Qmin"),
-                           UnitTexts("Qmax"),
                            UnitTexts("Height"),
                            UnitTexts("Length"),
                            UnitTexts("Depth"),
+                           "",
+                           "",
                            UnitTexts("KG"),
                            "lit",
-                           ""},
+                           UnitTexts("Qmax")},
                           BackColor:=Color.Empty)
             End If
 
@@ -191,14 +191,14 @@ Public Class HeatingBoilersList
                 .AddCell(m.Name, aHorizontalAlignment:=Style.HorizontalAlignments.Right)
                 ' N0, N1 and N2 round to 0, 1 and 2 decimals and use the current culture's
                 ' separators.
-                .AddCells({$"{m.Qmin:N2}",
-                           $"{m.Qmax:N2}",
-                           $"{m.Height:N0}",
+                .AddCells({$"{m.Height:N0}",
                            $"{m.Length:N0}",
                            $"{m.Depth:N0}",
+                           $"{m.Port4.DNViewValue}",
+                           $"{m.Port1.DNViewValue}/{m.Port2.DNViewValue}",
                            $"{m.KG:N1}",
                            $"{m.WATER_LT:N1}",
-                           ""})
+                           $"{m.Qmin:N2} - {m.Qmax:N2}"})
             Next
         End With
         Return oTable
