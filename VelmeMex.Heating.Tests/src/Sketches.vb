@@ -226,6 +226,16 @@ Public Class Sketches
         Assert.AreEqual(2, resketched.Where(Function(e) e Is radiator).Count)
     End Sub
 
+    ''' <summary>An outdoor unit with top-side fans has both grey control faces, the second one too.</summary>
+    <TestMethod()>
+    Public Sub OutDoorUnitWithTopSideFans_HasBothControlFaces()
+        Dim doc As New vdDocument
+        Dim figs = New VelmeMex.Heating.Products.Sketcher(doc).GetOutDoorUnitWithTopSideFans3DFigures(doc, 1, 1, 1, 1, Color.White, VelmeMex.Drawings.ViewTypes3D.Solid)
+        Dim faces = figs.OfType(Of VectorDraw.Professional.vdFigures.vdPolyface).Where(Function(f) f.PenColor.SystemColor = Color.Gray).ToList
+        Assert.AreEqual(2, faces.Count)
+        Assert.IsTrue(faces.All(Function(f) f.FaceCount > 0))
+    End Sub
+
     <TestMethod()>
     Public Sub TagTextAngle()
     End Sub

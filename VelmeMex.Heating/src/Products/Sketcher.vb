@@ -177,6 +177,14 @@ Namespace Products
                 Dim p9F03b1 As Point = p9F03.Polar(Angle - (Math.PI / 2), 0.001)
                 ControlBaseFace.Vertexes.Add(New VelmeMex.Geometry.Vertex(p9F03b1))
             Next
+            ControlBaseFace2 = New Polyline
+            ' The front edge p9F5-p9F6, 0.1 in from each end, pushed 0.001 out and raised to H1/2:
+            ' the caller extrudes it by H1/2 - 0.1, so this strip spans Z = H1/2 to H1 - 0.1.
+            For Each p9F03 As Point In New List(Of Point) From {p9F5.Polar(Angle + Math.PI, 0.1), p9F6.Polar(Angle, 0.1)}
+                Dim p9F03b1 As Point = p9F03.Polar(Angle - (Math.PI / 2), 0.001)
+                p9F03b1.Z += H1 / 2
+                ControlBaseFace2.Vertexes.Add(New VelmeMex.Geometry.Vertex(p9F03b1))
+            Next
             Return pl140
         End Function
     End Class
