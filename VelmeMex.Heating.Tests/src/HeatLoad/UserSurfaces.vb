@@ -122,6 +122,21 @@ Namespace HeatLoad
     Assert.IsTrue(room.HeatLoad > before, $"{room.HeatLoad} W, {before} W before")
   End Sub
 
+  ''' <summary>The room's calculation sheet lists its user surface, Ak × Uk, and totals it.</summary>
+  <TestMethod()> Public Sub HeatLossCalculationSheet_ListsAndTotalsTheSurfaces()
+    ClickRoomTool()
+    ClickBoxPoints(0, 0, 5, 5, True, True)
+    Dim room As Heating.Room = prjh.Rooms(Nothing, Nothing).Single
+    ClickHeatLoadRibbonTab()
+    SelectTreeNode("HeatLoadTree", Function(node) node.Tag Is bld.Rooms.Single)
+    FocusedPanelTester.GetControl(Of Heating.UI.HeatLoad.pnlRoom)().Action("AddSurface")
+    Dim s = room.ArchRoom.Surfaces.Single
+    Dim d = New Heating.Reports.HeatLossCalculationSheet(prjh, room).Document
+    Dim texts = d.ActiveSection.Content.Elements.OfType(Of VelmeMex.Documents.Table).First.Cells.Select(Function(c) c.ToString).ToList
+    CollectionAssert.Contains(texts, s.Label)
+    Assert.AreEqual((s.Area * s.U).ToString("N3"), texts.Last)
+  End Sub
+
   <TestMethod()> Public Sub AddUserSurface_ThenUndo()
     Dim room As Heating.Room
     ClickRoomTool()

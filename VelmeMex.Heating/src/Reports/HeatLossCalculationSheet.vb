@@ -56,8 +56,13 @@ Namespace Reports
             BuildingElements.AddCells(New String() {"Nr", "Surface name", "Area (Ak) [m²]", "Uk [W/m²·K]", "Product"}, sH, Nothing, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal)
 
             Dim sum As Double = 0
+            For Each s As Surface In _Room.ArchRoom.Surfaces
+                BuildingElements.AddCells(New String() {i.ToString, s.Label, s.Area.ToString("N2"), s.U.ToString("N3"), (s.Area * s.U).ToString("N3")})
+                sum += s.Area * s.U
+                i += 1
+            Next
 
-            BuildingElements.AddCells(New String() {"", "", "Total"}, sD, Nothing, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal)
+            BuildingElements.AddCells(New String() {"", "", "", "Total"}, sD, Nothing, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal)
             BuildingElements.AddCell(sum.ToString("N3"), sD, Color.LightGray, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal, -1.0F)
 
             D.Add(BuildingElements)
@@ -66,8 +71,14 @@ Namespace Reports
 
             LinearThermalBridges.AddCells(New String() {"Nr", "Name/code", "Ψi [W/m·K]", "li [m]", "Product [W/k]"}, Nothing, Color.LightGray, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal)
             Dim sumTB As Double = 0
+            i = 1
+            For Each b As ThermalBridge In _Room.ArchRoom.ThermalBridges
+                LinearThermalBridges.AddCells(New String() {i.ToString, b.Code, b.Psi.ToString("N3"), b.Length.ToString("N2"), (b.Psi * b.Length).ToString("N3")})
+                sumTB += b.Psi * b.Length
+                i += 1
+            Next
 
-            LinearThermalBridges.AddCells(New String() {"", "", "Total"}, sD, Nothing, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal)
+            LinearThermalBridges.AddCells(New String() {"", "", "", "Total"}, sD, Nothing, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal)
             LinearThermalBridges.AddCell(sumTB.ToString("N3"), sD, Color.LightGray, Style.HorizontalAlignments.Default, Style.VerticalAlignments.Center, 1, 1, 0.02F, 0.02F, 0.02F, 0.02F, 0.05F, 0.05F, 0.05F, 0.05F, Table.Cell.TextOrientations.Horizontal, -1.0F)
 
             D.Add(LinearThermalBridges)
