@@ -312,6 +312,24 @@ Namespace Tests
             Assert.AreSame(grid.Rows(0).ChildBands(0).Rows(0), grid.ActiveCell.Row)
         End Sub
 
+        ''' <summary>Circuit rows grouped by a column head their group with the busbar of the group's first circuit.</summary>
+        <TestMethod()> Public Sub CircuitsViewGroupRowNamesTheCircuitsBusbar()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            circuits.Action("insertcircuit")
+            Application.DoEvents()
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            ' The stand-in grid makes no group-by rows: one is made over the circuit rows and its event raised as the grid does.
+            Dim flags = System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Public
+            Dim rows = grid.Rows(0).ChildBands(0).Rows
+            Dim group = CType(Activator.CreateInstance(GetType(Infragistics.Win.UltraWinGrid.UltraGridGroupByRow), flags, Nothing, {rows(0).Band}, Nothing), Infragistics.Win.UltraWinGrid.UltraGridGroupByRow)
+            GetType(Infragistics.Win.UltraWinGrid.UltraGridGroupByRow).GetProperty("Rows").SetValue(group, rows)
+            GetType(UI.pnlCircuits).GetMethod("GridCircuits_InitializeGroupByRow", flags).Invoke(circuits, {grid, New Infragistics.Win.UltraWinGrid.InitializeGroupByRowEventArgs(group, False)})
+            Assert.AreEqual(board.MainBusbar.Name, group.Description)
+        End Sub
+
         ''' <summary>Two circuits copied from a board and pasted onto its busbar come in as one change, which undoes and redoes.</summary>
         <TestMethod()> Public Sub CircuitsViewPastesCopiedCircuitsAsOneUndoableChange()
             Dim board As Pinakas = Nothing

@@ -382,7 +382,7 @@ Partial Public Class pnlCircuits
         ' depends on whether it has children.
         e.Row.ExpansionIndicator = Infragistics.Win.UltraWinGrid.ShowExpansionIndicator.CheckOnExpand
         ' The group caption comes from the parent bus bar of the group's first circuit row.
-        e.Row.Description = DirectCast(e.Row.Rows(0).ListObject, Electrical.Elements.Circuit).ParentBusBar.Name
+        e.Row.Description = DirectCast(e.Row.Rows(0).ListObject, CircuitRow).Circuit.ParentBusBar.Name
 
     End Sub
 #End Region
