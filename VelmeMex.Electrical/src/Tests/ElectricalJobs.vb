@@ -978,6 +978,28 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>Libraries -> Switchgear materials: Cut with a detail row active in the details grid takes that detail alone; the material stays in the tree, selected.</summary>
+        <TestMethod()> Public Sub SwitchgearMaterialDetailCutKeepsItsMaterial()
+            Using pnl As New Libraries.UI.pnlLibSwitchgearMaterials, f As New Form
+                f.Controls.Add(pnl) : f.Show()
+                Dim mccb = SwitchgearMaterials.SharedLib.GetDefaultMaterial(Material.DefaultMaterials.MCCB_3P_TMU)
+                pnl.MyTree.SelectedNode = VelmeMex.WindowsForms.Treeview.GetTreeNodeByTag(mccb, pnl.MyTree.Nodes)
+                ' Read before the row is made active: each read of MaterialDetails sorts it, which rebinds the grid.
+                Dim count = mccb.MaterialDetails.Count
+                Dim details = CType(pnl.Controls.Find("GridDetails", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+                details.Focus()
+                details.ActiveRow = details.Rows(0)
+                Dim detail = CType(details.ActiveRow.ListObject, MaterialDetails)
+                Try
+                    pnl.Action("cut")
+                    Assert.AreSame(mccb, pnl.MyTree.SelectedNode.Tag)
+                    Assert.AreEqual(count - 1, mccb.MaterialDetails.Count)
+                Finally
+                    If Not mccb.MaterialDetails.Contains(detail) Then mccb.MaterialDetails.Add(detail)
+                End Try
+            End Using
+        End Sub
+
         ''' <summary>Libraries -> Characteristics names each device of the MCB and MCCB groups in its tree.</summary>
         <TestMethod()> Public Sub CharacteristicsLibraryNamesItsDevices()
             Using pnl As New Libraries.UI.pnlLibCharacteristics, f As New Form

@@ -492,14 +492,17 @@ Namespace Libraries.UI
 				cmd = New Command(changes, "CutItems", AddressOf LoadTreeAndSelect, Me.MyTree.SelectedNode.Tag)
 				cmd.Execute(False)
 				RaiseEvent DataChanged(cmd, Me)
-				' the removed item is removed from the tree as well and the parent node is selected
-				Me.MyTree.BeginUpdate()
-				Dim tNode As TreeNode = Me.MyTree.SelectedNode
-				' Order matters: the parent must be selected first, because the next line removes
-				' tNode from the children of whatever node is selected then.
-				Me.MyTree.SelectedNode = Me.MyTree.SelectedNode.Parent
-				Me.MyTree.SelectedNode.Nodes.Remove(tNode)
-				Me.MyTree.EndUpdate()
+				' the removed item is removed from the tree as well and the parent node is selected;
+				' a cut material detail has no node, so its material stays
+				If changes(0).DataObject Is Me.MyTree.SelectedNode.Tag Then
+					Me.MyTree.BeginUpdate()
+					Dim tNode As TreeNode = Me.MyTree.SelectedNode
+					' Order matters: the parent must be selected first, because the next line removes
+					' tNode from the children of whatever node is selected then.
+					Me.MyTree.SelectedNode = Me.MyTree.SelectedNode.Parent
+					Me.MyTree.SelectedNode.Nodes.Remove(tNode)
+					Me.MyTree.EndUpdate()
+				End If
 			End If
 			EnableDisableTools()
 		End Sub
