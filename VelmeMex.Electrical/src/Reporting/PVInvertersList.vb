@@ -158,7 +158,7 @@ Public Class PVInvertersList
 
     Private Function GetModelsInputTable(Family As PVInverterTable) As Documents.Table
         ' The widths sum to 100 across 12 columns. The header rows must total 12 cells per row:
-        ' 1+1+1+5+4 on the group row, then 9 captions, 9 symbols and 9 units. The first three
+        ' 1+1+1+9 on the group row, then 9 captions, 9 symbols and 9 units. The first three
         ' cells span all four header rows.
         Dim Tbl As New Documents.Table(PageNetWidth, New Single() {3, 20, 10, 7, 8, 7, 7, 9, 6, 8, 7, 8})
         With Tbl
@@ -172,8 +172,7 @@ Public Class PVInvertersList
             .AddCell(_Strings.LocalizedString("No"), colspan:=1, rowspan:=4)
             .AddCell(_Strings.LocalizedString("Model"), colspan:=1, rowspan:=4)
             .AddCell(_Strings.LocalizedString("CatalogueNo"), colspan:=1, rowspan:=4)
-            .AddCell(_Strings.LocalizedString("DCInput"), colspan:=5, rowspan:=1)
-            .AddCell(_Strings.LocalizedString("Dimensions"), colspan:=4, rowspan:=1)
+            .AddCell(_Strings.LocalizedString("DCInput"), colspan:=9, rowspan:=1)
             .AddCells({_Strings.LocalizedString("RatedDCPower"),
                        _Strings.LocalizedString("NumberMPPT"),
                        _Strings.LocalizedString("NumberDCPairs"),
@@ -225,7 +224,8 @@ Public Class PVInvertersList
             .AddCell(_Strings.LocalizedString("No"), colspan:=1, rowspan:=4)
             .AddCell(_Strings.LocalizedString("Model"), colspan:=1, rowspan:=4)
             .AddCell(_Strings.LocalizedString("CatalogueNo"), colspan:=1, rowspan:=4)
-            .AddCell(_Strings.LocalizedString("ACOutput"), colspan:=9, rowspan:=1)
+            .AddCell(_Strings.LocalizedString("ACOutput"), colspan:=5, rowspan:=1)
+            .AddCell(_Strings.LocalizedString("Dimensions"), colspan:=4, rowspan:=1)
             .AddCells({_Strings.LocalizedString("RatedACPower"),
                        _Strings.LocalizedString("MaxACKVA"),
                        _Strings.LocalizedString("MaxCurrentAC"),

@@ -89,6 +89,20 @@ Namespace Tests
             Assert.AreEqual("Sockets", circuit.Load.LoadTypeName)
         End Sub
 
+        ''' <summary>The PV inverters list heads the models' nine DC values DC input, and the output table's height, width, depth and weight Dimensions.</summary>
+        <TestMethod()> Public Sub PVInvertersListHeadsTheDimensionsOverTheOutputSizes()
+            Dim family As New Products.PVInverterTable("Job inverters")
+            family.Models.Add(New Products.PVInverterModel)
+            Dim doc As New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports("", Nothing))
+            Dim report As New Reporting.PVInvertersList(doc, {family})
+            report.FillContent()
+            ' The last two tables are the models' input and output; their second row holds the group heads.
+            Dim tables = report.Content.Elements.OfType(Of VelmeMex.Documents.Table).ToList
+            Dim heads = Function(t As VelmeMex.Documents.Table) String.Join(", ", t.Rows(1).Cells.Select(Function(c) c.ToString & " " & c.ColumnSpan))
+            Assert.AreEqual("No 1, Model 1, Catalogue no 1, DC input 9", heads(tables(tables.Count - 2)))
+            Assert.AreEqual("No 1, Model 1, Catalogue no 1, AC output 5, Dimensions 4", heads(tables.Last))
+        End Sub
+
         ''' <summary>An undo reaching the Reports tab leaves its boards checked for the reports.</summary>
         <TestMethod()> Public Sub ReportsUndoKeepsTheBoardsChecked()
             Dim project As New ElectricalProject("Job reports undo", ElectricalStandard.IEC60364, "")
