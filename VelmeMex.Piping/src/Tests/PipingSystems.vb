@@ -124,6 +124,9 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A fire pump's inlet is its suction port (Port1) and its outlet its discharge port (Port2).
+    ''' </summary>
     <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
     Public Sub FirePumpOutletCarriesTheDischargePort()
         Dim pump As New PumpModel(1, "Fire pump", New PumpTable("Fire pumps", PumpTable.Types.FirePump))
