@@ -130,6 +130,7 @@ Imports VelmeMex.TSystem.ComponentModel
         _ChangeType = ChangeTypes.ChangePropertyValue
         _XControl = XControl
         _DataObject = dataObject
+        _Description = description
         ' The old value is stored as given; nothing checks that it matches the object's current
         ' value.
         Me.OldValue = oldValue
@@ -151,6 +152,7 @@ Imports VelmeMex.TSystem.ComponentModel
         _ChangeType = ChangeTypes.ChangePropertyValue
         _XControl = XControl
         _DataObject = dataObject
+        _Description = Description
         ' The old value is read now, before any execution. Only a direct property of dataObject is
         ' found here, case-insensitive and including non-public ones; a dotted path finds none and
         ' GetValue then throws NullReferenceException.
