@@ -1551,13 +1551,13 @@ Public Class Units
 			Dim result As Double = 0
 			Select Case FromUnit
 				Case Weight.lbs
-					baseValue = nValue * 2.2046226218
+					baseValue = nValue / 2.2046226218
 				Case Weight.kg
 					baseValue = nValue
 			End Select
 			Select Case ToUnit
 				Case Weight.lbs
-					result = baseValue / 2.2046226218
+					result = baseValue * 2.2046226218
 				Case Weight.kg
 					result = baseValue
 			End Select

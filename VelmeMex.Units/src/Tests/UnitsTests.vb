@@ -62,6 +62,13 @@ Public Class UnitsTests
     End Sub
 
     <TestMethod()>
+    Public Sub ConvertsPoundsAndKilograms()
+        ' 1 lb = 0.4536 kg, so 10 lb is 4.536 kg and 1 kg is 2.2046 lb.
+        Assert.AreEqual(4.5359237, Units.Convert(10, Units.Weight.lbs, Units.Weight.kg), 0.000001)
+        Assert.AreEqual(2.2046226218, Units.Convert(1, Units.Weight.kg, Units.Weight.lbs), 0.000001)
+    End Sub
+
+    <TestMethod()>
     Public Sub InitialInfinityClampsToMax()
         Assert.AreEqual(10.0, New DataTypes.TDoubleU(Double.PositiveInfinity, Units.Length.meter, Min:=0, Max:=10).Value)
         Assert.AreEqual(10.0, New DataTypes.TDoubleC(Double.PositiveInfinity, Min:=0, Max:=10).Value)
