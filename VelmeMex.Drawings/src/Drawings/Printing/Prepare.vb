@@ -167,12 +167,13 @@ Public Class Prepare
             Case FormFile.FormTypes.AbsolutePath
                 FormInsert = vdUtil.Blocks.AddBlockFromFileAndInsert(Document, PrintSettings.Form.FilePath, New gPoint(0, 0), System.Math.PI * 0, 1, Nothing, "", FormAttributes)
             Case FormFile.FormTypes.Embedded
-                ' The form drawing is loaded into the same document and then turned into a block
-                ' from it.
+                ' The form drawing is loaded into a document of its own and then turned into a
+                ' block of this document.
                 Dim ms As New System.IO.MemoryStream(PrintSettings.Form.EmbeddedFile.Data)
                 Dim res As Boolean = False
-                res = vdxFcnv.ConversionUtilities.LoadFromStream(Document, ms, ".dwg")
-                FormInsert = Drawings.Blocks.AddBlockFromDocument(Document, Document, New gPoint(0, 0), System.Math.PI * 0, 1, Nothing, "", FormAttributes)
+                Dim FormDoc As New vdDocumentComponent()
+                res = vdxFcnv.ConversionUtilities.LoadFromStream(FormDoc.Document, ms, ".dwg")
+                FormInsert = Drawings.Blocks.AddBlockFromDocument(Document, FormDoc.Document, New gPoint(0, 0), System.Math.PI * 0, 1, Nothing, "", FormAttributes)
                 ms.Close()
         End Select
 
