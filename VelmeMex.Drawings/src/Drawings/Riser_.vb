@@ -71,8 +71,9 @@ Namespace Drawings
         End Property
 
         ''' <summary>
-        ''' FloorNameGetter and DictFloorY have no defaults, so the caller must set them. DictFloorY
-        ''' must also hold at least one floor.
+        ''' FloorNameGetter and DictFloorY default to one floor, named "", at height 0, so without
+        ''' sketchParameters every node sits on it. A DictFloorY the caller sets must hold at least
+        ''' one floor.
         ''' </summary>
         Public Shared Function GetFrom(root As TreeNode(Of T), Optional sketchParameters As TreeSketchParameters(Of T) = Nothing) As TreeNodeSketchRiserView(Of T)
             If sketchParameters Is Nothing Then
@@ -401,7 +402,7 @@ continue_while:
 
     ''' <summary>
     ''' dy_bet_cables, dy_floor_BoxTop and TextHeight2 default to 0, and FloorNameGetter and
-    ''' DictFloorY default to Nothing.
+    ''' DictFloorY to one floor, named "", at height 0.
     ''' </summary>
     Public Class TreeSketchParameters(Of T)
         Public Property X_Start As Double
@@ -416,8 +417,8 @@ continue_while:
         Public Property TextHeight2 As Double
         Public Property ConnectorLinesType As ConnectorLinesType = ConnectorLinesType.Diagonal
         Public Property TextGetter As Func(Of T, String) = Function(f) f.ToString
-        Public Property FloorNameGetter As Func(Of T, String)
-        Public Property DictFloorY As Dictionary(Of String, Double)
+        Public Property FloorNameGetter As Func(Of T, String) = Function(f) ""
+        Public Property DictFloorY As New Dictionary(Of String, Double) From {{"", 0.0}}
 
     End Class
 End Namespace

@@ -21,6 +21,20 @@ Public Class TreeSketchTests
         Dim Doc As vdDocument = View.ToDocument
     End Sub
 
+    ''' <summary>
+    ''' Without parameters the riser view puts every node on one floor: the root at X_Start and
+    ''' its children to its right at the same height.
+    ''' </summary>
+    <Test.TestMethod>
+    Public Sub RiserViewWithDefaultParameters()
+        Dim View = TreeNodeSketchRiserView(Of String).GetFrom(GetSimpleTree())
+
+        Dim A = View.Children.Cast(Of TreeNodeSketchRiserView(Of String)).First
+        Test.Assert.AreEqual(0.0, View.TopLeftPoint.X)
+        Test.Assert.AreEqual(View.TopLeftPoint.Y, A.TopLeftPoint.Y)
+        Test.Assert.IsTrue(A.TopLeftPoint.X > View.TopLeftPoint.X)
+    End Sub
+
 
     ''' <summary>
     ''' Root has A(C(H, I, J(K(L))), D) and B(E, F, G). This covers nodes with one, two and three
