@@ -174,6 +174,19 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub ImportIntoABuildingWithAFloor_KeepsTheFilesFloorsOnly()
+      Dim file = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(BuildingModelJobs).Assembly.Location), "templates", "newproject_English.heatingproj")
+      Dim fresh As New Building With {.Units = bld.Units}
+      Call New Tools.BuildingImporter(fresh, Nothing).ImportFromFile(file)
+      ' A building that has a floor of its own before the import takes the file's floors in its place.
+      Dim target As New Building With {.Units = bld.Units}
+      target.Floors.Add(New Floor("Old floor", 0, target))
+      Call New Tools.BuildingImporter(target, Nothing).ImportFromFile(file)
+      Assert.AreEqual(fresh.Floors.Count, target.Floors.Count)
+      Assert.IsFalse(target.Floors.Any(Function(f) f.Name = "Old floor"))
+    End Sub
+
+    <TestMethod>
     Public Sub CompositeWallSettings_OpenOnANewBuildingWithItsPreview()
       Using frm As New UI.frmCompositeWallSettings(bld)
         frm.Show()

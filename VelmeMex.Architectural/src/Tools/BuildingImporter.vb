@@ -37,6 +37,7 @@ Public Class BuildingImporter
         ' only at the end.
         _Building.RemoveHandlers()
         Try
+            _Building.Floors.Clear()
             _Building.Flats.Clear()
             _Building.Rooms.Clear()
 
