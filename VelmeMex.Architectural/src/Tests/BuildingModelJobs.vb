@@ -207,6 +207,24 @@ Namespace Tests
     End Sub
 
     <TestMethod>
+    Public Sub CompositeWallSettings_RightColumnSameAsLeftTakesTheLeftPsiAndBridgeTick()
+      Dim s = bld.ToolSettings.CompositeWallSettings
+      Using frm As New UI.frmCompositeWallSettings(bld)
+        frm.CheckRightColumnSameAsLeft.Checked = False
+        frm.TextLeftColumnThermalBridgeCode.Text = "C1"
+        frm.TextRightColumnThermalBridgeCode.Text = "C2"
+        frm.nmLeftColumnThermalBridgePsi.Value = 0.3D
+        frm.nmRightColumnThermalBridgePsi.Value = 0.1D
+        frm.CheckAddLeftColumnThermalBridge.Checked = True
+        frm.CheckAddRightColumnThermalBridge.Checked = False
+        ' Ticking "same as left" copies the whole left column into the right one.
+        frm.CheckRightColumnSameAsLeft.Checked = True
+        Assert.AreEqual(0.3, s.RightColumnThermalBridgePsi.Value, 0.0001)
+        Assert.IsTrue(s.AddRightColumnThermalBridge.Value)
+      End Using
+    End Sub
+
+    <TestMethod>
     Public Sub EnvelopeTab_AddsAConstructionTypeToTheProject()
       Dim count = bld.ConstructionTypes.Count
       VelmeMex.Tests.Abbreviations.ClickRibbonTab("TabBuildingEnvelope")

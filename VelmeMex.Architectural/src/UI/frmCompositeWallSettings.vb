@@ -292,6 +292,8 @@ Public Class frmCompositeWallSettings
             Me.ComboRightColumnConstructionType.SelectedItem = Me.ComboLeftColumnConstructionType.SelectedItem
             Me.nmRightColumnWidth.Value = Me.nmLeftColumnWidth.Value
             Me.TextRightColumnThermalBridgeCode.Text = Me.TextLeftColumnThermalBridgeCode.Text
+            Me.nmRightColumnThermalBridgePsi.Value = Me.nmLeftColumnThermalBridgePsi.Value
+            Me.CheckAddRightColumnThermalBridge.Checked = Me.CheckAddLeftColumnThermalBridge.Checked
         End If
     End Sub
 #End Region
