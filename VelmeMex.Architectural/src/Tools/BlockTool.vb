@@ -145,6 +145,9 @@ Public Class BlockTool
       If blocksGallery.Items.Count <> blocksFromDisk.Length Then
          blocksGallery.Items.Clear()
          LoadBlocksGallery()
+         blocksGallery.Visible = blocksGallery.Items.Any
+         Dim noBlocksLabel = _Toolset.GetTool("NoBlocks")
+         If noBlocksLabel IsNot Nothing Then noBlocksLabel.Visible = Not blocksGallery.Items.Any
       End If
    End Sub
 
