@@ -57,6 +57,23 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>Installations -> declaration: a declaration saved with Serialize loads back with DeSerialize field for field (the stamp tick, the justification, the supplier's area, the charge-station tick).</summary>
+        <TestMethod()> Public Sub DeclarationLoadsBackWhatItSaved()
+            Dim yde As New Installations.YDE With {.StampCheck = False, .TimePeriodJustification = "Yearly", .OwnerName = "Owner", .ParoxosPerioxh = "Area", .YpobolisDate = "01/02/2024", .CarsChargeStationExistsCheck = True, .ExtraOrdinaryInspectionReason = "Fire"}
+            Dim stream As New IO.MemoryStream
+            Dim writer As New XProjectXmlWriter(stream)
+            yde.Serialize(writer) : writer.Close()
+            Dim loaded As New Installations.YDE
+            loaded.DeSerialize(New XProjectXmlReader(New IO.MemoryStream(stream.ToArray)))
+            Assert.IsFalse(loaded.StampCheck)
+            Assert.AreEqual("Yearly", loaded.TimePeriodJustification)
+            Assert.AreEqual("Owner", loaded.OwnerName)
+            Assert.AreEqual("Area", loaded.ParoxosPerioxh)
+            Assert.AreEqual("01/02/2024", loaded.YpobolisDate)
+            Assert.IsTrue(loaded.CarsChargeStationExistsCheck)
+            Assert.AreEqual("Fire", loaded.ExtraOrdinaryInspectionReason)
+        End Sub
+
     End Class
 
 End Namespace
