@@ -74,6 +74,27 @@ Namespace Tests
             Assert.AreEqual("Fire", loaded.ExtraOrdinaryInspectionReason)
         End Sub
 
+        ''' <summary>Libraries -> Circuits: Export of a circuit whose category the new library lacks puts the category with the circuit in the exported file, and adds no category to the user library.</summary>
+        <TestMethod()> Public Sub CircuitExportedInAnOwnCategoryGoesToTheExportedLibrary()
+            Using pnl As New Libraries.UI.pnlLibCircuits
+                Dim flags = System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance
+                Dim user = CType(GetType(Libraries.UI.pnlLibCircuits).GetField("_libUserFeeders", flags).GetValue(pnl), Feeders)
+                Dim count = user.FeederCategories.Count
+                Dim category As New FeederCategory With {.ID = 9999, .Name = "Own"}
+                Dim feeder As New Feeder With {.Name = "Pump " & Guid.NewGuid.ToString("N")}
+                category.Feeders.Add(feeder)
+                Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "Feeders_" & Guid.NewGuid.ToString("N") & ".lib")
+                ' As Export does: the selected circuits into a new library, saved as the chosen file.
+                Dim exported As New Feeders
+                GetType(Libraries.UI.pnlLibCircuits).GetMethod("GetAddFeedersToLibActions", flags).Invoke(pnl, {New List(Of Feeder) From {feeder}, exported, file, True})
+                exported.SaveAs(file)
+                Assert.AreEqual(count, user.FeederCategories.Count)
+                Dim read As New Feeders(VelmeMex.Libraries.LibraryType.UserDefined, file)
+                Assert.AreEqual("Own", read.GetFeeders.Single(Function(f) f.Name = feeder.Name).Category.Name)
+                IO.File.Delete(file)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace

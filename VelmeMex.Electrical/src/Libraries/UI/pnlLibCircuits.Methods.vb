@@ -234,9 +234,11 @@ Partial Public Class pnlLibCircuits
             Dim targetcat As FeederCategory = TargetLib.GetFeederCategory(feed.Category.ID)
             If targetcat Is Nothing Then
                 targetcat = CopyUtil.GetCopy(Of FeederCategory)(feed.Category)
+                ' The copy takes the category without its circuits; the selected ones are added below.
+                targetcat.Feeders.Clear()
                 targetcat.guid = New Guid
-                lstActions.Add(UndoableChange.AddToList(TargetLib, Me._libUserFeeders.FeederCategories, Nothing, "", -1))
-                Me._libUserFeeders.FeederCategories.Add(targetcat)
+                lstActions.Add(UndoableChange.AddToList(targetcat, TargetLib.FeederCategories, Nothing, "", -1))
+                TargetLib.FeederCategories.Add(targetcat)
             End If
             ' The library receives a copy, so the circuit in the source library is not changed.
             Dim CopyFeed As Feeder = CopyUtil.GetCopy(Of Feeder)(feed)
