@@ -1538,9 +1538,9 @@ Namespace Libraries
                     lastU2TSG = U2TSG
                 End If
             Next
-            ' Unlike the Icn variant, this returns Nothing whenever no matching device reaches
-            ' minIcu. With matches rated 10 and 25 kA and minIcu 30, the caller gets Nothing.
-            Return Nothing
+            ' As in the Icn variant, the last match seen is the highest Icu available (25 kA with
+            ' matches rated 10 and 25 kA and minIcu 30), or Nothing when nothing matched at all.
+            Return lastU2TSG
         End Function
 
 #End Region

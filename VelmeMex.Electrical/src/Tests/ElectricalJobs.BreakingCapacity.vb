@@ -21,5 +21,16 @@ Namespace Tests
                 Assert.AreEqual(36.0, frm.I_cu)
             End Using
         End Sub
+
+        ''' <summary>
+        ''' Where no matching device reaches the asked Icu, the MCCB alternative (SelectIcuAlternative)
+        ''' is the highest-rated match, as SelectIcnAlternative gives for Icn.
+        ''' </summary>
+        <TestMethod()> Public Sub IcuAlternativeBelowTheAskedIcuIsTheHighestMatch()
+            Dim m10 As New Libraries.Material With {.I_cu = 10}
+            Dim m25 As New Libraries.Material With {.I_cu = 25}
+            Dim materials As New VelmeMex.TSystem.ComponentModel.ExtendedList(Of Libraries.Material) From {m25, m10}
+            Assert.AreSame(m25, m10.SelectIcuAlternative(materials, 30))
+        End Sub
     End Class
 End Namespace
