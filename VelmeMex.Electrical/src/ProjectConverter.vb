@@ -890,7 +890,8 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
         Dim i As Integer = 0
 
         ' Only the first code sets the busbar phases. The busbar becomes 3-phase when the panel is
-        ' 3-phase and that material has at least 3 poles, and 1-phase otherwise. Reading stops at
+        ' 3-phase and that material has at least 3 poles, and 1-phase otherwise; a first code missing
+        ' from the library leaves the phases the busbar took from its parent. Reading stops at
         ' the "busbar" token, because the codes after it belong to the feeder circuit.
         For Each materialCode As String In Materials.Split(";"c)
             If materialCode.Trim.ToLowerInvariant = "busbar" Then
@@ -901,7 +902,7 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
             If materialCode = "MB.02.03" Then materialCode = "MB.11.02"
             If materialCode = "MB.03.01" Then materialCode = "MB.11.02"
             Dim oMater As Material = SwitchgearMaterials.SharedLib().GetMaterial(materialCode)
-            If fitFase Then
+            If fitFase AndAlso oMater IsNot Nothing Then
                 If BusBar.Pinakas.Phases = 3 AndAlso Not oMater.Poles < 3 Then
                     BusBar.Phases = 3
                 Else

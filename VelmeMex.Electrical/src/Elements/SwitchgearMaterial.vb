@@ -1061,11 +1061,11 @@ Public Class SwitchgearMaterial : Implements ISerializable, IProtectiveDeviceCur
     ''' <summary>
     ''' Picks the catalogue size for the device. It runs only once the object is initialized, sizing
     ''' is not manual, and a parent with a panel is attached. Otherwise the current detail is left
-    ''' untouched. A dummy material also leaves it untouched.
+    ''' untouched. A dummy or missing material also leaves it untouched.
     ''' </summary>
     Public Sub SizeLibMaterialDetail()
         If _IsInitialized AndAlso Not MaterialDetailManually AndAlso Me.ItemWithMaterials IsNot Nothing AndAlso Me.ItemWithMaterials.Pinakas IsNot Nothing Then
-            If Me.LibMaterial.IsDummy Then Exit Sub
+            If Me.LibMaterial Is Nothing OrElse Me.LibMaterial.IsDummy Then Exit Sub
             ' The detail is cleared before the search. So when no catalogue entry fits,
             ' LibMaterialDetails ends up Nothing rather than keeping the previous size.
             Me.LibMaterialDetails = Nothing

@@ -37,5 +37,21 @@ Namespace Tests
             End Try
         End Sub
 
+        ''' <summary>
+        ''' A sub-busbar row of an old project whose first busbar code is not in the material library
+        ''' converts: the busbar gets no material for it and keeps the phases it took from its board.
+        ''' </summary>
+        <TestMethod()> Public Sub OldSubBusbarWithAnUnknownMaterialConverts()
+            Dim converter As New ProjectConverter(VelmeMex.TSystem.UnitTestsUtil.TestDataFile("OldProject.mdb"), VelmeMex.Applications.Application.Current.FileExtension)
+            Dim project As New ElectricalProject("Job conversion", ElectricalStandard.IEC60364, "")
+            Dim board = project.PPCNode.GetSubPinakesRecursive()(0)
+            Dim busbar As New BusBar(board.MainBusbar, project.ElectricalSettings, False)
+            board.MainBusbar.BusBarElements.Add(busbar)
+            Dim populate = GetType(ProjectConverter).GetMethod("PopulateBusBarWithMaterialsAndCorrectPhases", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
+            populate.Invoke(converter, {project, busbar, "XX.99.99;busbar;MB.11.01", New String() {"40"}})
+            Assert.AreEqual(0, busbar.Materials.Count)
+            Assert.AreEqual(board.MainBusbar.Phases, busbar.Phases)
+        End Sub
+
     End Class
 End Namespace
