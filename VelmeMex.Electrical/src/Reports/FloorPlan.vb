@@ -136,6 +136,9 @@ Public Class FloorPlan
                 End If
             Case VelmeMex.Drawings.Printing.FormFile.FormTypes.Embedded
                 Dim TemplateDC As New vdDocumentComponent
+                Dim ms As New MemoryStream(_floor.PrintSettings.Form.EmbeddedFile.Data)
+                vdxFcnv.ConversionUtilities.LoadFromStream(TemplateDC.Document, ms, ".dwg")
+                ms.Close()
                 Return Blocks.AddBlockFromDocument(_dc.Document, TemplateDC.Document, New gPoint(0, 0), 0, 1, formLayerName, "", formAttributeValues)
             Case VelmeMex.Drawings.Printing.FormFile.FormTypes.SetupDeployed
                 ' Standard forms are looked up by name under the "drawingforms" folder of the

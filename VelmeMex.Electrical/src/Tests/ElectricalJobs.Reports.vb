@@ -113,6 +113,17 @@ Namespace Tests
             End Using
         End Sub
 
+        ''' <summary>A floor plan whose print form is a drawing embedded in the project stands on that form: the form's block holds its figures.</summary>
+        <TestMethod()> Public Sub FloorPlanOnAnEmbeddedFormHoldsTheForm()
+            Dim project As New ElectricalProject("Job embedded form", ElectricalStandard.IEC60364, "")
+            Dim floor = project.GetNewFloor("Ground floor", 0)
+            Dim formFile = Global.VelmeMex.Applications.Application.Current.Folders.StartupPath("drawingforms", "A3_landscape.dwg")
+            floor.PrintSettings.Form = New VelmeMex.Drawings.Printing.FormFile(VelmeMex.Drawings.Printing.FormFile.FormTypes.Embedded, formFile, New VelmeMex.Models.EmbeddedFile(formFile, Now, "", ""))
+            Dim doc As New VelmeMex.Documents.Document("Reports", VelmeMex.Documents.Template.Reports("", Nothing))
+            Dim report As New Reports.FloorPlan(doc, project, floor)
+            Assert.IsTrue(report.GetFormBlock("Form", New Dictionary(Of String, String)).Block.Entities.Count > 0)
+        End Sub
+
     End Class
 
 End Namespace
