@@ -191,8 +191,8 @@ Namespace Reports
 				Dim rowIndex As String = e.Cell.Row.Cells(RowIndexColumn).Value.ToString()
 
 				' Prices are stored under the row's RowIndex, the same key UpdateTotals reads
-				' back, so they reapply when the table is rebuilt. All inverter rows share "100"
-				' and all battery rows share "200".
+				' back, so they reapply when the table is rebuilt. Inverter rows are keyed "100" and
+				' battery rows "200", each followed by its model, so each model keeps its own price.
 				project.SymbolUnitPrices(rowIndex) = unitPrice
 
 			End If
@@ -387,7 +387,7 @@ Namespace Reports
 
 			For Each inverter As Inverter_Symbol In project.GetBuildingInverterSymbols
 				Dim drInverter As DataRow = table.NewRow()
-				drInverter(HandoverReportGrid.RowIndexColumn) = "100"
+				drInverter(HandoverReportGrid.RowIndexColumn) = "100" & inverter.ModelName
 				drInverter(HandoverReportGrid.SymbolNameColumn) = String.Format("{0} , {1}, {2}", SimpleLocalization.L("Photovoltaic inverter", "Φ/Β Αντιστροφέας"), inverter.Name, inverter.ModelName)
 
 				Dim col1 As DataColumn
@@ -409,7 +409,7 @@ Namespace Reports
 
 			For Each battery As Battery_Symbol In project.GetBuildingBatterySymbols
 				Dim drBattery As DataRow = table.NewRow()
-				drBattery(HandoverReportGrid.RowIndexColumn) = "200"
+				drBattery(HandoverReportGrid.RowIndexColumn) = "200" & battery.ModelName
 				drBattery(HandoverReportGrid.SymbolNameColumn) = String.Format("{0} , {1}, {2}", SimpleLocalization.L("Solar battery", "Μπαταρία ηλιακών"), battery.Name, battery.ModelName)
 
 				Dim col As DataColumn

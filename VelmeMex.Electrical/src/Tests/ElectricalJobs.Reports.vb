@@ -124,6 +124,33 @@ Namespace Tests
             Assert.IsTrue(report.GetFormBlock("Form", New Dictionary(Of String, String)).Block.Entities.Count > 0)
         End Sub
 
+        ''' <summary>A unit price typed in the handover sheet for one of two inverters of different models stays with its model: rebuilt, the other inverter has none.</summary>
+        <TestMethod()> Public Sub HandoverSheetPricesEachInverterModelApart()
+            Dim project As New ElectricalProject("Job handover prices", ElectricalStandard.IEC60364, "")
+            ' A plan symbol with no room gives the sheet its no-room column, where the inverters are counted.
+            project.Building.Elements.Add(New eSymbol With {.LibSymbol = Libraries.Symbols.SharedLib.SymbolGroups.SelectMany(Function(g) g.Symbols).First(Function(l) l.ShowInReport201)})
+            For Each name In {"Inverter A", "Inverter B"}
+                project.Building.Elements.Add(New Inverter_Symbol With {.Name = name, .Model = New Products.PVInverterModel With {.Name = name}})
+            Next
+            Using frm As New Form With {.ClientSize = New Size(1000, 800)}
+                Dim grid As New Reports.HandoverReportGrid With {.Dock = DockStyle.Fill}
+                frm.Controls.Add(grid)
+                frm.Show()
+                grid.UpdateSourceFrom(project)
+                ' The user types a price into the first inverter's row and leaves the cell.
+                Dim view As DataGridView = grid
+                view.CurrentCell = view.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("SymbolName").Value.ToString.EndsWith("Inverter A")).Cells("UnitPrice")
+                Assert.IsTrue(view.BeginEdit(True))
+                view.EditingControl.Text = "500"
+                view.EndEdit()
+                Application.DoEvents()
+                grid.UpdateSourceFrom(project)
+                Dim price = Function(model As String) CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow).Single(Function(r) r("SymbolName").ToString.EndsWith(model))("UnitPrice").ToString
+                Assert.AreEqual("500", price("Inverter A"))
+                Assert.AreEqual("", price("Inverter B"))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
