@@ -466,8 +466,12 @@ Namespace Sketches
             '[Transformer's Cable 2]
             Dim trafo2R_Ohm As Double = 0
             Dim trafo2X_Ohm As Double = 0
+            Dim LVCable2R_Ohm As Double = 0
+            Dim LVCable2X_Ohm As Double = 0
+            Dim MVCable2R_Ohm As Double = 0
+            Dim MVCable2X_Ohm As Double = 0
 
-            AddLowVoltageCablePlusImpedance(retBlock, trafo2.LowVoltageCable, p11, p22, trafo2R_Ohm, trafo2X_Ohm)
+            AddLowVoltageCablePlusImpedance(retBlock, trafo2.LowVoltageCable, p11, p22, LVCable2R_Ohm, LVCable2X_Ohm)
             '======================================================================================================
             '[Trafo Sketch + Paramerous]
             p11 = p11.Polar(pi, 50)
@@ -477,9 +481,9 @@ Namespace Sketches
             'MV Cable 
             p11 = p11.Polar(pi, 50)
             p22 = p22.Polar(pi, 50)
-            AddMedumVoltageCablePlusImpedance(retBlock, trafo2.MediumVoltageCable, p11, p22, trafo2R_Ohm, trafo2X_Ohm)
-            Dim LV2 As Double = LVCableR_Ohm + trafoR_Ohm + MVCableR_Ohm
-            Dim LVs2 As Double = LVCableX_Ohm + trafoX_Ohm + MVCableX_Ohm
+            AddMedumVoltageCablePlusImpedance(retBlock, trafo2.MediumVoltageCable, p11, p22, MVCable2R_Ohm, MVCable2X_Ohm)
+            Dim LV2 As Double = LVCable2R_Ohm + trafo2R_Ohm + MVCable2R_Ohm
+            Dim LVs2 As Double = LVCable2X_Ohm + trafo2X_Ohm + MVCable2X_Ohm
 
             '==============================================================
             Dim LVConnection_rth As Double = 0
