@@ -298,6 +298,21 @@ Namespace Tests
             Assert.AreSame(row, grid.ActiveRow)
         End Sub
 
+        ''' <summary>Insert busbar and Add coupler with no row of the circuits grid active add their bar under the board's main busbar.</summary>
+        <TestMethod()> Public Sub CircuitsViewAddsBusbarsWithNoActiveRow()
+            Dim board As Pinakas = Nothing
+            Dim dist = DistributionWithBoard(board)
+            ShowView(dist, "DistributionViewCircuits")
+            Dim circuits = CType(dist.ActiveInterface, UI.pnlCircuits)
+            Dim grid = CType(circuits.Controls.Find("GridCircuits", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim bars = board.MainBusbar.GetSubBusBars.Count
+            For Each name In {"insertbusbar", "addcoupler"}
+                grid.ActiveRow = Nothing
+                circuits.Action(name)
+            Next
+            Assert.AreEqual(bars + 2, board.MainBusbar.GetSubBusBars.Count)
+        End Sub
+
         ''' <summary>Down from a click on the busbar row makes a cell of the circuit below it current, so a typed digit edits that circuit.</summary>
         <TestMethod()> Public Sub CircuitsViewDownFromTheBusbarRowActivatesACircuitCell()
             Dim board As Pinakas = Nothing

@@ -173,7 +173,7 @@ Namespace UI
 
                     ' The first argument is always True here, since only "addcoupler" reaches this
                     ' case.
-                    Dim cmdd As ElementCommand = _pnlDistribution.AddBusBarCommand(cmd.ToLowerInvariant = "addcoupler", ActiveBusBarElement.FirstParentTopBar)
+                    Dim cmdd As ElementCommand = _pnlDistribution.AddBusBarCommand(cmd.ToLowerInvariant = "addcoupler", If(ActiveBusBarElement, ActiveBusBar).FirstParentTopBar)
                     RaiseEvent DataChanged(cmdd, Me)
                     HandleUndoRedo("afterdo", cmdd)
 
@@ -185,8 +185,8 @@ Namespace UI
 
                     ' Or evaluates both sides, so ActiveBusBar has to be set whenever
                     ' ActiveBusBarElement is. The new busbar goes right after the active element:
-                    ' index 2 gives 3. In every other case a busbar is added under the element's
-                    ' top bar.
+                    ' index 2 gives 3. In every other case a busbar is added under the top bar of the
+                    ' element, or of the active busbar when no element is active.
                     If ActiveBusBarElement IsNot Nothing AndAlso (ActiveBusBar.IsMainBusBar Or ActiveBusBar.IsCoupler) Then
                         Dim InsertCmd As ElementCommand = _pnlDistribution.InsertBusBarCommand(ActiveBusBar.BusBarElements.IndexOf(ActiveBusBarElement) + 1, ActiveBusBar)
                         If InsertCmd IsNot Nothing Then
@@ -194,7 +194,7 @@ Namespace UI
                             HandleUndoRedo("afterdo", InsertCmd)
                         End If
                     Else
-                        Dim cmddd As ElementCommand = _pnlDistribution.AddBusBarCommand(False, ActiveBusBarElement.FirstParentTopBar)
+                        Dim cmddd As ElementCommand = _pnlDistribution.AddBusBarCommand(False, If(ActiveBusBarElement, ActiveBusBar).FirstParentTopBar)
                         RaiseEvent DataChanged(cmddd, Me)
                         HandleUndoRedo("afterdo", cmddd)
                     End If
