@@ -291,7 +291,7 @@ Namespace Elements
         End Property
 
         ''' <summary>
-        ''' Reached through PipeRoute, so the tag properties, sketches and this getter need a route
+        ''' Reached through PipeRoute, so TagTextVisible, sketches and this getter need a route
         ''' assigned.
         ''' </summary>
         Public ReadOnly Property Project As IProjectWithPiping
@@ -1826,7 +1826,7 @@ Namespace Elements
         Public ReadOnly Property TagText As String
             Get
                 Dim lTagLines As New List(Of String)
-                If Project IsNot Nothing AndAlso PipeRoute IsNot Nothing Then
+                If PipeRoute IsNot Nothing AndAlso Project IsNot Nothing Then
 
                     Dim ProjectSettings = PipeRoute.Project.PipeSettings
                     ' The fluid prefix is added before the mode check, so NonePipeRoute still

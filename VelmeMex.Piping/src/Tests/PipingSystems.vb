@@ -135,6 +135,14 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
     End Sub
 
     ''' <summary>
+    ''' A pipe that has no pipe route yet has an empty tag.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub PipeWithoutRouteHasAnEmptyTag()
+        Assert.AreEqual("", New VelmeMex.Heating.Elements.ConnectionPipe().TagText)
+    End Sub
+
+    ''' <summary>
     ''' In assembly view every part is lowered by L8; the upper nut of a ball valve without a third
     ''' nut (L12 = 0) keeps its shape and turn.
     ''' </summary>
