@@ -646,7 +646,7 @@ Public Class PumpModel
     Dim RevolutionRadius As Double = DN / 2 '50/2=25mm
     Dim Diameter_1 As Double = 0 : Dim Diameter_2 As Double = 0
     Dim Diameter_3 As Double = 0 : Dim Diameter_4 As Double = 0
-    If Port1.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_228 Then
+    If Port1.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_228 OrElse Port1.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_7 OrElse Port1.DNViewUnits = ModelConnection.PipeDNViewUnits.Metric_Thread Then
       Select Case Port1.DNViewUnits
         Case ModelConnection.PipeDNViewUnits.ISO_228
           Dim ISO_228 As ModelConnection.ISO_228 = Port1.DN_ISO_228

@@ -143,6 +143,28 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
     End Sub
 
     ''' <summary>
+    ''' In ISO 7 and in ISO 228 the pump's 1" ports have the same thread sizes, so both pumps are
+    ''' drawn alike.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub PumpWithIso7PortsIsDrawnLikeIso228()
+        Dim bounds = Function(viewUnits As ModelConnection.PipeDNViewUnits)
+                         Dim pump As New PumpModel(1, "Circulator", New PumpTable("Circulators", PumpTable.Types.Circulator)) With {.DIM_L0 = 180, .DIM_L1 = 250}
+                         pump.Port1.DNViewUnits = viewUnits
+                         pump.Port1.DN_Enum = ModelConnection.ISO_228.OneInches
+                         Return pump.GetModel3DFigures(New VectorDraw.Professional.vdObjects.vdDocument(), Units.Length.meter, VelmeMex.Drawings.ViewTypes3D.Render).Select(Function(f) f.BoundingBox).ToList
+                     End Function
+        Dim iso228 = bounds(ModelConnection.PipeDNViewUnits.ISO_228)
+        Dim iso7 = bounds(ModelConnection.PipeDNViewUnits.ISO_7)
+        Assert.AreEqual(iso228.Count, iso7.Count)
+        For i = 0 To iso228.Count - 1
+            Assert.AreEqual(iso228(i).Min.x, iso7(i).Min.x, 0.000001)
+            Assert.AreEqual(iso228(i).Max.x, iso7(i).Max.x, 0.000001)
+            Assert.AreEqual(iso228(i).Max.y, iso7(i).Max.y, 0.000001)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' In assembly view every part is lowered by L8; the upper nut of a ball valve without a third
     ''' nut (L12 = 0) keeps its shape and turn.
     ''' </summary>
