@@ -77,6 +77,15 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         AssertPipePolyline(cps(7), "-0,02500;0,05275;0,78000 -0,02500;0,05275;0,97000")
     End Sub
 
+    ''' <summary>
+    ''' A heating boiler without a model, as a project file builds it, still gives its legend text:
+    ''' the missing model shows as "!!!" and no output.
+    ''' </summary>
+    <TestMethod()> Public Sub HeatingBoilerWithoutModel_HasItsTextInfo()
+        Dim boiler As New HeatingBoiler() With {.Name = "HB1", .Project = VelmeMex.Heating.Tests.Abbreviations.prjh}
+        StringAssert.StartsWith(boiler.TextInfo, "HB1" & vbCrLf & "!!!")
+    End Sub
+
     Private Sub AssertPipePolyline(pipe As VelmeMex.Heating.Elements.ConnectionPipe, polylineString As String)
         ''"0,07500;0,05275;0,97000 0,07500;0,05275;0,82000"
         Dim e = pipe.Polyline.ToString

@@ -325,7 +325,7 @@ Namespace Elements
                 ' holding a model that is not a HeatBoilerModel therefore makes DirectCast throw.
                 ' Heat pumps report the OU_ dimensions of their model.
                 Select Case True
-                    Case TypeOf Me Is HeatingBoiler : Return DirectCast(ProductModel, HeatBoilerModel)?.Length
+                    Case TypeOf Me Is HeatingBoiler : Return If(DirectCast(ProductModel, HeatBoilerModel)?.Length, 0)
                     Case TypeOf Me Is GasBoiler : Return DirectCast(ProductModel, GasBoilerModel)?.Length
                     Case TypeOf Me Is HeatPump : Return DirectCast(ProductModel, HeatPumpModel)?.OU_Length
                     Case Else : Return 0
@@ -339,7 +339,7 @@ Namespace Elements
         Public ReadOnly Property Depth As Double
             Get
                 Select Case True
-                    Case TypeOf Me Is HeatingBoiler : Return DirectCast(ProductModel, HeatBoilerModel)?.Depth
+                    Case TypeOf Me Is HeatingBoiler : Return If(DirectCast(ProductModel, HeatBoilerModel)?.Depth, 0)
                     Case TypeOf Me Is GasBoiler : Return DirectCast(ProductModel, GasBoilerModel)?.Depth
                     Case TypeOf Me Is HeatPump : Return DirectCast(ProductModel, HeatPumpModel)?.OU_Depth
                     Case Else : Return 0
@@ -353,7 +353,7 @@ Namespace Elements
         Protected ReadOnly Property Height As Double
             Get
                 Select Case True
-                    Case TypeOf Me Is HeatingBoiler : Return DirectCast(ProductModel, HeatBoilerModel)?.Height
+                    Case TypeOf Me Is HeatingBoiler : Return If(DirectCast(ProductModel, HeatBoilerModel)?.Height, 0)
                     Case TypeOf Me Is GasBoiler : Return DirectCast(ProductModel, GasBoilerModel)?.Height
                     Case TypeOf Me Is HeatPump : Return DirectCast(ProductModel, HeatPumpModel)?.OU_Height
                     Case Else : Return 0

@@ -92,7 +92,7 @@ Namespace Elements
 
         Public Overrides ReadOnly Property TextInfo As String
             Get
-                Return $"{MyBase.TextInfo}{vbCrLf}{ModelDimensions}{vbCrLf}{Model.Qmax:N0} {UnitkW}"
+                Return $"{MyBase.TextInfo}{vbCrLf}{ModelDimensions}{vbCrLf}{Model?.Qmax:N0} {UnitkW}"
             End Get
         End Property
 
