@@ -1011,6 +1011,21 @@ Imports VectorDraw.Professional.vdObjects
         Assert.AreSame(fcu, route.FromElement)
     End Sub
 
+    ''' <summary>
+    ''' A ducted unit's return spigots end on its inlet plenum box below the body and its supply
+    ''' spigots on its outlet box above, where its 3-D figure draws the two boxes.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub DuctedFCU_SpigotsSitOnTheirPlenumBoxes()
+        TestInitialize()
+        Abbreviations.ClickDuctedFanCoilTool()
+        Architectural.Tests.Abbreviations.Click(1, 2)
+        Dim fcu = Architectural.Tests.Abbreviations.bld.Elements.OfType(Of FanCoilUnit).Last
+        Dim inletZ = fcu.ConnectionInletSpigots.First.Point.Z
+        Dim outletZ = fcu.ConnectionOutletSpigots.First.Point.Z
+        Assert.IsTrue(outletZ - inletZ > (fcu.Model.Height + fcu.PlenumInletHeight + fcu.PlenumOutletHeight) / 1000, $"inlet {inletZ}, outlet {outletZ}")
+    End Sub
+
     <TestMethod()>
     Public Sub LoopPipe_StartsOnAManifoldsSecondaryPort_AndClosesThroughARadiator()
         TestInitialize()

@@ -201,7 +201,7 @@ Public Class FCUModel
             ' spigot at L/2. N = 0 or less skips the loop and returns an empty list.
             Dim X0 = (L - (N - 1) * D1) / 2
             For i = 1 To N
-                Dim mc As New ModelConnection(ModelConnection.Sides.Top, X0 + (i - 1) * D1, Y, 50, DN, ModelConnection.PipeDNViewUnits.Alum_Spiral, ModelConnection.TypeOfThread.None)
+                Dim mc As New ModelConnection(ModelConnection.Sides.Bottom, X0 + (i - 1) * D1, Y, 50, DN, ModelConnection.PipeDNViewUnits.Alum_Spiral, ModelConnection.TypeOfThread.None)
                 Dim crInlet = mc.GetVectorOnSurface(Me.Center, 0, Me.Length / 1000, Me.Depth / 1000, Me.Height / 1000, ModelConnection.Directions.Inlet)
                 ' The port is moved along Z by the plenum inlet height, converted from mm to m.
                 ' This puts it on the plenum box rather than on the unit face.
@@ -236,7 +236,7 @@ Public Class FCUModel
             Dim X0 = (L - (N - 1) * D1) / 2
             Dim Y = Me.Depth / 2
             For i = 1 To N
-                Dim mc As New ModelConnection(ModelConnection.Sides.Bottom, X0 + (i - 1) * D1, Y, 50, DN, ModelConnection.PipeDNViewUnits.Alum_Spiral, ModelConnection.TypeOfThread.None)
+                Dim mc As New ModelConnection(ModelConnection.Sides.Top, X0 + (i - 1) * D1, Y, 50, DN, ModelConnection.PipeDNViewUnits.Alum_Spiral, ModelConnection.TypeOfThread.None)
                 Dim crOutlet = mc.GetVectorOnSurface(Me.Center, 0, Me.Length / 1000, Me.Depth / 1000, Me.Height / 1000, ModelConnection.Directions.Outlet)
                 ' Outlet spigots are moved by the plenum outlet height, in the opposite Z
                 ' direction to the inlet spigots.
