@@ -1458,7 +1458,7 @@ Namespace Tools
 
                 Dim arr As ExtendedList(Of PipeRoute) = pipe.Project.HydronicTree.GetAllPipeRoutesInTree(rootElement)
                 For Each PR As PipeRoute In arr
-                    If PR.Model.PipeTable.Type = PipeTable.TubeType.Rigid Then
+                    If PR.Model IsNot Nothing AndAlso PR.Model.PipeTable.Type = PipeTable.TubeType.Rigid Then
                         changes.Add(New UndoableChange(PR, "PipingSystem", PS, PR.PipingSystem))
                         changes.Add(New UndoableChange(PR, "ProductTable", model.PipeTable, PR.ModelTable))
                         ' The model is changed only for ByUser sizing. Auto-sized routes get only
