@@ -180,7 +180,17 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         Assert.AreEqual(plain.Min.z, assembled.Min.z, 0.000001)
         Assert.AreEqual(plain.Max.z, assembled.Max.z, 0.000001)
     End Sub
-
+    ''' <summary>
+    ''' Dragging a segment of a mixed heating water pipe whose start is connected to nothing moves
+    ''' the segment.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub MixedWaterPipeWithFreeStartMovesItsSegment()
+        Dim pipe As New VelmeMex.Heating.Elements.ConnectionPipe("P1", New Geometry.Point(0, 0, 0), New Geometry.Point(2, 0, 0), Nothing, Nothing, Nothing) With {.PipeFluid = Elements.PipeRunningFluid.HeatingWaterMix}
+        Dim editor As New Tools.ConnectionPipeEditor(New VelmeMex.Heating.Tools.PipeTool())
+        Dim changes = editor.GetLineSegmentMoveChanges(New Architectural.Elements.aPoint(1, 0, 0), New Architectural.Elements.aPoint(1, 1, 0), New Geometry.Line(New Geometry.Point(0, 0, 0), New Geometry.Point(2, 0, 0), ""), pipe, True, 0.1)
+        Assert.AreEqual(2, changes.Count)
+    End Sub
 
 End Class
 End Namespace

@@ -490,7 +490,7 @@ Namespace Tools
                         'Snap For Points Alignment
                         Dim otherElement = PropertiesUtil.GetPropertyValue(PropertyName, pipe, True)
                         ' Matches any element type whose name contains "HeatEmitter".
-                        If otherElement.GetType.Name.Contains("HeatEmitter") Then
+                        If otherElement IsNot Nothing AndAlso otherElement.GetType.Name.Contains("HeatEmitter") Then
                             UndoChanges.Add(New UndoableChange(pipe, PropertyName, Nothing, otherElement))
                         End If
 
@@ -506,8 +506,8 @@ Namespace Tools
             ' A two-vertex pipe moves only one end. It is vertex 0 when FromElement's name equals
             ' MovedElementName, otherwise vertex 1.
             If pipe.Polyline.Vertexes.Count = 2 Then
-                Dim FromPipePoint As Point = If(pipe.FromElement.Name = MovedElementName, pipe.Polyline.Vertexes(0), pipe.Polyline.Vertexes(1))
-                Dim FromMovePoint As Point = If(pipe.FromElement.Name = MovedElementName, LinToFig.FromPoint, LinToFig.ToPoint)
+                Dim FromPipePoint As Point = If(pipe.FromElement IsNot Nothing AndAlso pipe.FromElement.Name = MovedElementName, pipe.Polyline.Vertexes(0), pipe.Polyline.Vertexes(1))
+                Dim FromMovePoint As Point = If(pipe.FromElement IsNot Nothing AndAlso pipe.FromElement.Name = MovedElementName, LinToFig.FromPoint, LinToFig.ToPoint)
                 UndoChanges.Add(New UndoableChange(FromPipePoint, "X", FromMovePoint.X, FromPipePoint.X))
                 UndoChanges.Add(New UndoableChange(FromPipePoint, "Y", FromMovePoint.Y, FromPipePoint.Y))
                 UndoChanges(UndoChanges.Count - 1).ElementModified = pipe
