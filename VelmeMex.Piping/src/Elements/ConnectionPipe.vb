@@ -321,7 +321,7 @@ Namespace Elements
         Public Overridable ReadOnly Property TextInfo As String
             Get
                 Dim lPipeRouteName = If(PipeRoute Is Nothing, "", PipeRoute.Name & ".")
-                Dim lModelName = If(PipeRoute.Model Is Nothing, "-", PipeRoute.Model.Name)
+                Dim lModelName = If(PipeRoute?.Model Is Nothing, "-", PipeRoute.Model.Name)
                 Return lPipeRouteName & Name & vbNewLine & lModelName
             End Get
         End Property

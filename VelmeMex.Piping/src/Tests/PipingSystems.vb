@@ -180,6 +180,16 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         Assert.AreEqual(plain.Min.z, assembled.Min.z, 0.000001)
         Assert.AreEqual(plain.Max.z, assembled.Max.z, 0.000001)
     End Sub
+
+    ''' <summary>
+    ''' A pipe that has no pipe route yet shows its name and no model in its text info.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub PipeWithoutRouteHasItsTextInfo()
+        Dim pipe As New VelmeMex.Heating.Elements.ConnectionPipe() With {.Name = "P1"}
+        Assert.AreEqual("P1" & vbNewLine & "-", pipe.TextInfo)
+    End Sub
+
     ''' <summary>
     ''' Dragging a segment of a mixed heating water pipe whose start is connected to nothing moves
     ''' the segment.
