@@ -56,6 +56,22 @@ Namespace Tests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Selecting several manifolds replaces the grid's properties with the shared ones and fills the
+    ''' Flat list with the building's flats.
+    ''' </summary>
+    <TestMethod>
+    Public Sub SeveralManifoldsShowTheirSharedProperties()
+        frm.ClickRibbonTab("TabModel")
+        frm.ClickRibbonButtonLike("ManifoldTool")
+        Dim tool = CType(pnl.ActiveTool, Tools.ManifoldTool)
+        Dim grid As New VelmeMex.WindowsForms.XPropertyGrid("English")
+        grid.Initialize({"Name", "Model"})
+        tool.InitializePropertyGrid(grid, New List(Of Architectural.Elements.Element) From {New Manifold(), New Manifold()})
+        Assert.IsFalse(grid.Properties.ContainsKey("Model"))
+        Assert.AreEqual(bld.Flats.Count + 1, grid.Properties("Flat").ComboBoxItems.Count)
+    End Sub
+
     Private Class TestManifoldTool
         Inherits Tools.ManifoldTool
         Protected Overrides Function GetPipeTool() As Tools.PipeTool

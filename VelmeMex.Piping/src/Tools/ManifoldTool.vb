@@ -419,12 +419,12 @@ Public MustInherit Class ManifoldTool
 #Region "Property grid"
 
     ''' <summary>
-    ''' An empty selection leaves the grid untouched. Every selected element must be a Manifold, or
-    ''' the cast throws.
+    ''' An empty selection leaves the grid untouched. A single selected element must be a Manifold,
+    ''' or the cast throws.
     ''' </summary>
     Public Sub InitializePropertyGrid(proGrid As XPropertyGrid, selection As List(Of Element)) Implements ITool.InitializePropertyGrid
         If selection.Count = 1 Then InitializePropertyGridSingleItem(proGrid, DirectCast(selection.Single, Manifold))
-        If selection.Count > 1 Then InitializePropertyGridMultipleItems(proGrid, selection.Cast(Of Manifold))
+        If selection.Count > 1 Then InitializePropertyGridForMultipleItems(proGrid, selection)
     End Sub
 
     Public Sub InitializePropertyGridMultipleItems(proGrid As XPropertyGrid, manifolds As IEnumerable(Of Manifold))
