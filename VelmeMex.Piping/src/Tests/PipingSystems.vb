@@ -202,5 +202,23 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         Assert.AreEqual(2, changes.Count)
     End Sub
 
+    ''' <summary>
+    ''' In assembly view the copper female adapter steps out to its thread at L0 - L1, as in its
+    ''' detailed view.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub CopperFemaleAdapterInAssemblyViewStepsToItsThread()
+        Dim table As New PipeAccessoryTable() With {.Modeler = PipeAccessoryTable.Modeler3D.AdapterStraightScrewFemale}
+        Dim adapter As New PipeAccessoryModel() With {.PipeAccessoryTable = table, .DIM_L0 = 40, .DIM_L1 = 15, .DIM_L2 = 10, .DIM_L5 = 30, .DIM_L6 = 8}
+        adapter.Port1.DNViewUnits = ModelConnection.PipeDNViewUnits.Cu_Steel_OD
+        adapter.Port1.DN_Enum = ModelConnection.Cu_OD.Diam15
+        adapter.Port2.DNViewUnits = ModelConnection.PipeDNViewUnits.ISO_228
+        adapter.Port2.DN_Enum = ModelConnection.ISO_228.one_to_2
+        adapter.UpdateInformationModeler()
+        Dim body = CType(adapter.Modeler.GetAccessoryModel3DFigures(New VectorDraw.Professional.vdObjects.vdDocument(), VelmeMex.Drawings.ViewTypes3D.Render, System.Drawing.Color.Gray, True, 8)(0), VectorDraw.Professional.vdFigures.vdPolyface)
+        Assert.IsTrue(body.VertexList.Any(Function(v) System.Math.Abs(v.y - 0.025) < 0.000001))
+    End Sub
+
+
 End Class
 End Namespace

@@ -248,7 +248,7 @@ Namespace Products.Sketches.Accessories
 
 				Dim Section As New Polyline
 				If lAssemblyView Then
-					Section = New Polyline(True, Origin, Point3, Point4, Point5, Point6, Point7, Point9, Point8)
+					Section = New Polyline(True, Origin, Point1, Point2, Point3, Point4, Point5, Point6, Point7, Point9, Point8)
 				Else
 					Section.Vertexes.Add(New Vertex(Origin))
 					Section.Vertexes.Add(New Vertex(Point1))
