@@ -98,6 +98,7 @@ Namespace Products.Sketches.Accessories
 					Next
 					ThreadHelp.Vertexes.Add(New Vertex(r4))
 					ThreadHelp.Vertexes.Add(New Vertex(r5))
+					ThreadHelp.IsClosed = True
 				End If
 
 				Dim Transformation As New Matrix
