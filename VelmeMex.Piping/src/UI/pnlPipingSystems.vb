@@ -850,7 +850,7 @@ Public Class pnlPipingSystems
         If MsgBox(MyStrings("Msg_ApplySettingsToAllPipes"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Dim changes As New List(Of UndoableChange)
             For Each pRoute In ActiveProject.PipeRoutes
-                If pRoute.Model.PipeTable.Type = PipeTable.TubeType.Rigid Then
+                If pRoute.Model IsNot Nothing AndAlso pRoute.Model.PipeTable.Type = PipeTable.TubeType.Rigid Then
                     changes.Add(New UndoableChange(pRoute, "PipingSystem", ActivePSystem, pRoute.PipingSystem))
                     changes.Add(New UndoableChange(pRoute, "ProductTable", Model.PipeTable, pRoute.ModelTable))
                     If pRoute.ModelSizing = Elements.Sizing.ByUser Then changes.Add(New UndoableChange(pRoute, "ProductModel", Model, pRoute.Model))
