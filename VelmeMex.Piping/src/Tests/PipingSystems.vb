@@ -219,6 +219,26 @@ PipingSystem.FittingTypes.Cross67ForDrainage,
         Assert.IsTrue(body.VertexList.Any(Function(v) System.Math.Abs(v.y - 0.025) < 0.000001))
     End Sub
 
+    ''' <summary>
+    ''' A flexible table picked for a pipe becomes its route's table, and for a route sized by the
+    ''' user the picked model becomes its model.
+    ''' </summary>
+    <Microsoft.VisualStudio.TestTools.UnitTesting.TestMethod()>
+    Public Sub FlexibleTablePickedForAPipeBecomesItsRoutesTable()
+        Dim oldTable As New PipeTable("PE-X 1", PipeTable.TubeType.Flexible)
+        Dim oldModel As New PipeModel(1, "16x2", 16, 12, 0.1, oldTable)
+        Dim newTable As New PipeTable("PE-X 2", PipeTable.TubeType.Flexible)
+        Dim newModel As New PipeModel(1, "17x2", 17, 13, 0.1, newTable)
+        Dim route As New VelmeMex.Heating.Elements.PipeRoute() With {.Project = Abbreviations.prji, .Model = oldModel, .ModelSizing = Elements.Sizing.ByUser}
+        Dim pipe As New VelmeMex.Heating.Elements.ConnectionPipe() With {.PipeRoute = route}
+        Dim getChanges = GetType(Tools.PipeTool).GetMethod("GetFlexiblePipeModelTableChanges", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Static)
+        For Each change As Undo.UndoableChange In CType(getChanges.Invoke(Nothing, {pipe, newModel}), List(Of Undo.UndoableChange))
+            change.Do_()
+        Next
+        Assert.AreSame(newTable, route.ModelTable)
+        Assert.AreSame(newModel, route.Model)
+    End Sub
+
 
 End Class
 End Namespace

@@ -1460,11 +1460,11 @@ Namespace Tools
                 For Each PR As PipeRoute In arr
                     If PR.Model IsNot Nothing AndAlso PR.Model.PipeTable.Type = PipeTable.TubeType.Rigid Then
                         changes.Add(New UndoableChange(PR, "PipingSystem", PS, PR.PipingSystem))
-                        changes.Add(New UndoableChange(PR, "ProductTable", model.PipeTable, PR.ModelTable))
+                        changes.Add(New UndoableChange(PR, "ModelTable", model.PipeTable, PR.ModelTable))
                         ' The model is changed only for ByUser sizing. Auto-sized routes get only
                         ' the new system and table.
                         If PR.ModelSizing = Sizing.ByUser Then
-                            changes.Add(New UndoableChange(PR, "ProductModel", model, PR.Model))
+                            changes.Add(New UndoableChange(PR, "Model", model, PR.Model))
 
                         End If
                         PR.NeedsResketch = True
@@ -1472,9 +1472,9 @@ Namespace Tools
                 Next
             Else
                 changes.Add(New UndoableChange(pipe, "PipeRoute.PipingSystem", PS, pipe.PipeRoute.PipingSystem))
-                changes.Add(New UndoableChange(pipe, "PipeRoute.ProductTable", model.Table, pipe.PipeRoute.ModelTable))
+                changes.Add(New UndoableChange(pipe, "PipeRoute.ModelTable", model.Table, pipe.PipeRoute.ModelTable))
                 If pipe.PipeRoute.ModelSizing = Sizing.ByUser Then
-                    changes.Add(New UndoableChange(pipe, "PipeRoute.ProductModel", model, pipe.PipeRoute.Model))
+                    changes.Add(New UndoableChange(pipe, "PipeRoute.Model", model, pipe.PipeRoute.Model))
 
                 End If
                 ' ElementModified goes on the last change, which is the table or the model
@@ -1491,9 +1491,9 @@ Namespace Tools
 
             ' Flexible tables change only the table and, for ByUser sizing, the model. There is no
             ' piping-system change and no tree-wide option.
-            changes.Add(New UndoableChange(pipe, "PipeRoute.ProductTable", model.Table, pipe.PipeRoute.ModelTable))
+            changes.Add(New UndoableChange(pipe, "PipeRoute.ModelTable", model.Table, pipe.PipeRoute.ModelTable))
             If pipe.PipeRoute.ModelSizing = Sizing.ByUser Then
-                changes.Add(New UndoableChange(pipe, "PipeRoute.ProductModel", model, pipe.PipeRoute.Model))
+                changes.Add(New UndoableChange(pipe, "PipeRoute.Model", model, pipe.PipeRoute.Model))
 
             End If
             changes(changes.Count - 1).ElementModified = pipe

@@ -852,8 +852,8 @@ Public Class pnlPipingSystems
             For Each pRoute In ActiveProject.PipeRoutes
                 If pRoute.Model IsNot Nothing AndAlso pRoute.Model.PipeTable.Type = PipeTable.TubeType.Rigid Then
                     changes.Add(New UndoableChange(pRoute, "PipingSystem", ActivePSystem, pRoute.PipingSystem))
-                    changes.Add(New UndoableChange(pRoute, "ProductTable", Model.PipeTable, pRoute.ModelTable))
-                    If pRoute.ModelSizing = Elements.Sizing.ByUser Then changes.Add(New UndoableChange(pRoute, "ProductModel", Model, pRoute.Model))
+                    changes.Add(New UndoableChange(pRoute, "ModelTable", Model.PipeTable, pRoute.ModelTable))
+                    If pRoute.ModelSizing = Elements.Sizing.ByUser Then changes.Add(New UndoableChange(pRoute, "Model", Model, pRoute.Model))
                 End If
             Next
 
