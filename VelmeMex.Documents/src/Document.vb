@@ -267,8 +267,8 @@ Public Class Document
 
 
     ''' <summary>
-    ''' Starts from the template's DefaultSection, or from a fresh section with this Title when no
-    ''' template is set, then replaces its orientation and paper size. The
+    ''' Starts from the template's DefaultSection, or from a fresh section when no template is set,
+    ''' then replaces its title, orientation and paper size. The
     ''' new section becomes active, so later Add calls go to it.
     ''' </summary>
     Public Function NewSection(Title As String,
@@ -278,6 +278,7 @@ Public Class Document
 
         Dim s As Section
         If _Template Is Nothing Then s = New Section(Title, PageOrientation, PaperSize, -1) Else s = _Template.DefaultSection.Copy
+        s.Title = Title
         s.Orientation = PageOrientation
         s.PaperSize = PaperSize
 

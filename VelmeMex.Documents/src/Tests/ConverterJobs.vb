@@ -108,6 +108,12 @@ Namespace Tests
         IO.File.Delete(file)
     End Sub
 
+    ''' <summary>A section added by NewSection to a document with a template takes the title it is given.</summary>
+    <TestMethod()> Public Sub NewSectionTakesItsTitle()
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        Assert.AreEqual("Results", doc.NewSection("Results").Title)
+    End Sub
+
     <TestMethod()> Public Sub HtmlBecomesElements()
         Dim doc As New Document("test", Template.Reports("", Nothing))
         Dim elements = New HTMLParser(doc).ParseHtml("<h2>Heating</h2><p>Load <b>Q = 1,45 kW</b></p><page></page>").ToList()
