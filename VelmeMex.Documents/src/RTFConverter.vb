@@ -183,7 +183,7 @@ Public Class RTFConverter
         Next
         sb.AppendLine("\pard")
 
-        ' A literal • has no case in CharToUnicode, so it becomes the \bullet control word here.
+        ' ToRTF already writes a • as \'95, the bullet of code page 1253, so none is left here.
         Return sb.ToString.Replace("•", "\bullet")
     End Function
 
@@ -324,7 +324,7 @@ Public Class RTFConverter
         sb.AppendLine(StylesTable(_Styles))
 
         sb.AppendLine("{\info")
-        If _Document IsNot Nothing Then sb.AppendLine("{\title " & _Document.Title & "}")
+        If _Document IsNot Nothing Then sb.AppendLine("{\title " & ToRTF(_Document.Title) & "}")
         sb.AppendLine("{\author John Doe}")
         sb.AppendLine("{\operator John Doe}")
         sb.AppendLine("{\version1}")
@@ -871,8 +871,8 @@ Public Class RTFConverter
 
         ' The placeholders become a backslash and braces again only after the inline tags and
         ' symbol images have been inserted. The per-character pass therefore never touches the
-        ' control words those two steps add. Any ☺, ☻ or ☼ already in the input also ends up as a
-        ' backslash or brace.
+        ' control words those two steps add. Any ☺, ☻ or ☼ already in the input was escaped by
+        ' CharToUnicode, so it stays that character.
         SingleCharString = Replace(SingleCharString, "☺", "\")
         SingleCharString = Replace(SingleCharString, "☻", "}")
         SingleCharString = Replace(SingleCharString, "☼", "{")
@@ -882,9 +882,8 @@ Public Class RTFConverter
 
     Private Shared Function CharToUnicode(str As String) As String
         Dim s As String = str
-        ' Only the characters listed get an RTF escape; everything else is returned unchanged.
-        ' Unlisted non-ASCII characters reach the file as raw text in the StreamWriter's default
-        ' UTF-8 encoding, not as escapes.
+        ' The characters listed get their RTF escape, any other character above 127 the one of
+        ' Case Else; ASCII is returned unchanged.
         Select Case str
         'https://www.rapidtables.com/code/text/ascii-table.html
         'standard asc table                                                                                
@@ -1012,6 +1011,18 @@ Public Class RTFConverter
                 s = "\u8592?" '8592    2190    2190    51 144    &larr;   Leftward arrow
             Case "≈"
                 s = "\u8776?" '8776    2248    2245    120 155    &asymp;   Almost equal to  / Approximate equality"
+
+            ' Any other character above 127 is written as \'hh in the code page 1253 declared in
+            ' FileStart when that holds it, else as \uN? with N a signed 16-bit number.
+            Case Else
+                If AscW(str) > 127 Then
+                    Dim b() As Byte = Encoding.GetEncoding(1253).GetBytes(str)
+                    If Encoding.GetEncoding(1253).GetString(b) = str Then
+                        s = "\'" & LCase(Hex(b(0)))
+                    Else
+                        s = "\u" & If(AscW(str) > 32767, AscW(str) - 65536, AscW(str)) & "?"
+                    End If
+                End If
         End Select
         Return s
     End Function

@@ -114,6 +114,22 @@ Namespace Tests
         Assert.AreEqual("Results", doc.NewSection("Results").Title)
     End Sub
 
+    ''' <summary>
+    ''' Characters outside the escape table are written as \'hh in the file's code page 1253 when it
+    ''' holds them (typographic quotes), else as \uN? (an accented Latin letter).
+    ''' </summary>
+    <TestMethod()> Public Sub CharactersOutsideTheEscapeTableAreEscapedInRtf()
+        Dim doc As New Document("Test report", Template.Empty("Test report"))
+        doc.Add(New Paragraph("Café " & ChrW(&H201C) & "menu" & ChrW(&H201D), doc.PlainStyle))
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".rtf")
+        Dim converter As New RTFConverter(False)
+        Dim failure As Exception = Nothing
+        AddHandler converter.ExceptionThrown, Sub(sender, ex) failure = ex
+        Assert.AreEqual(file, converter.Write(doc, file), If(failure?.ToString, ""))
+        StringAssert.Contains(IO.File.ReadAllText(file), "Caf\u233? \'93menu\'94")
+        IO.File.Delete(file)
+    End Sub
+
     <TestMethod()> Public Sub HtmlBecomesElements()
         Dim doc As New Document("test", Template.Reports("", Nothing))
         Dim elements = New HTMLParser(doc).ParseHtml("<h2>Heating</h2><p>Load <b>Q = 1,45 kW</b></p><page></page>").ToList()
