@@ -934,13 +934,13 @@ Public Class Units
 			Dim result As Double = 0
 			Select Case FromUnit
 				Case Density.lb_per_ft3
-					baseValue = nValue * 0.17599436818021824
+					baseValue = nValue * 16.018463373960138
 				Case Density.kg_per_m3
 					baseValue = nValue
 			End Select
 			Select Case ToUnit
 				Case Density.lb_per_ft3
-					result = baseValue / 0.17599436818021824
+					result = baseValue / 16.018463373960138
 				Case Density.kg_per_m3
 					result = baseValue
 			End Select

@@ -68,6 +68,15 @@ Public Class UnitsTests
         Assert.AreEqual(2.2046226218, Units.Convert(1, Units.Weight.kg, Units.Weight.lbs), 0.000001)
     End Sub
 
+    ''' <summary>
+    ''' 1 lb/ft³ = 0.45359237 kg / 0.3048³ m³ ≈ 16.0185 kg/m³, so water's 1000 kg/m³ is about 62.43 lb/ft³.
+    ''' </summary>
+    <TestMethod()>
+    Public Sub ConvertsPoundsPerCubicFootAndKilogramsPerCubicMetre()
+        Assert.AreEqual(160.18463, Units.Convert(10, Units.Density.lb_per_ft3, Units.Density.kg_per_m3), 0.00001)
+        Assert.AreEqual(62.427961, Units.Convert(1000, Units.Density.kg_per_m3, Units.Density.lb_per_ft3), 0.00001)
+    End Sub
+
     <TestMethod()>
     Public Sub InitialInfinityClampsToMax()
         Assert.AreEqual(10.0, New DataTypes.TDoubleU(Double.PositiveInfinity, Units.Length.meter, Min:=0, Max:=10).Value)
