@@ -178,10 +178,10 @@ Partial Public Class pnlRTFEditor
                     MsgBox(String.Format("Error saving file: {0}{1}{2}", arg.ToString, vbCrLf, ex.Message), MsgBoxStyle.Critical)
                 End Try
 
-            ' Every font command rebuilds the whole font from the toolset's style flags.
-            ' GetCurrentFont always uses Arial at 12 pt, so only the style changes.
+            ' Every font command rebuilds the whole font from the toolset's style flags. It keeps
+            ' the selection's font name and size, but for the name or size just picked (arg).
             Case "fontlist", "fontsize", "bold", "italics", "underline", "strikethrough"
-                txtEditor.SelectionFont = GetCurrentFont()
+                txtEditor.SelectionFont = GetCurrentFont(cmd.ToLowerInvariant, arg)
 
             Case "alignleft"
                 ' The other two alignment buttons are unchecked under the flag, so those state
@@ -239,12 +239,19 @@ Partial Public Class pnlRTFEditor
     End Function
 
 
-    Private Function GetCurrentFont() As Font
+    Private Function GetCurrentFont(cmd As String, arg As Object) As Font
         Dim tl As Tool = Nothing
         Dim Size As Single = 12
 
         tl = Nothing
         Dim Name As String = "Arial"
+        ' Arial at 12 pt stays only where the selection spans several fonts.
+        If txtEditor.SelectionFont IsNot Nothing Then
+            Name = txtEditor.SelectionFont.Name
+            Size = txtEditor.SelectionFont.SizeInPoints
+        End If
+        If cmd = "fontlist" AndAlso arg IsNot Nothing Then Name = arg.ToString
+        If cmd = "fontsize" AndAlso arg IsNot Nothing Then Size = CSng(arg)
 
         ' The style starts as Regular and each checked tool adds its flag. For example, Bold and
         ' Underline checked gives Bold Or Underline.
@@ -367,12 +374,13 @@ Partial Public Class pnlRTFEditor
 
     ''' <summary>
     ''' The stored tool state is updated before Action runs, so GetCurrentFont reads the new Checked
-    ''' values of Bold, Italics, Underline and Strikethrough.
+    ''' values of Bold, Italics, Underline and Strikethrough; the tool's new value (such as the font
+    ''' name or size picked) is Action's argument.
     ''' </summary>
     Public Sub UpdateMyToolset(ToolKey As String, e As ToolStateChangedEventArgs) Implements IHasToolSet.UpdateMyToolset
         _toolSet.UpdateToolState(ToolKey, e)
 
-        Action(ToolKey, Nothing)
+        Action(ToolKey, _toolSet.GetToolValue(ToolKey, e))
 
     End Sub
 
