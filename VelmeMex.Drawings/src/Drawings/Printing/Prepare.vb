@@ -97,7 +97,11 @@ Public Class Prepare
                     Dim bytes() As Byte = Convert.FromBase64String(att.Value)
                     Dim MS As New System.IO.MemoryStream(bytes)
                     Dim img As System.Drawing.Image
-                    img = System.Drawing.Image.FromStream(MS)
+                    ' A copy is returned, because an image made by Image.FromStream needs its stream
+                    ' open for its whole life, and the stream is closed here.
+                    Using fromStream = System.Drawing.Image.FromStream(MS)
+                        img = New System.Drawing.Bitmap(fromStream)
+                    End Using
                     MS.Close()
                     Return img
                 End If
