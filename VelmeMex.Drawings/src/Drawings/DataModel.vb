@@ -432,7 +432,12 @@ Namespace Drawings
                     If attributes.TryGetValue("FORMLOGO", sLogoBase64) = False Then Return Nothing
                     Dim bytes As Byte() = Convert.FromBase64String(sLogoBase64)
                     Dim ms As New System.IO.MemoryStream(bytes)
-                    Dim logo As System.Drawing.Image = System.Drawing.Image.FromStream(ms)
+                    Dim logo As System.Drawing.Image
+                    ' A copy is returned, because an image made by Image.FromStream needs its stream
+                    ' open for its whole life, and the stream is closed here.
+                    Using fromStream = System.Drawing.Image.FromStream(ms)
+                        logo = New System.Drawing.Bitmap(fromStream)
+                    End Using
                     ms.Close()
                     Return logo
                 Catch ex As Exception
