@@ -105,6 +105,22 @@ Namespace Tests
       Assert.AreEqual(0, bld.Elements.OfType(Of Column).Count)
     End Sub
 
+    ''' <summary>
+    ''' A column outlined across a wall cuts it and adds a thermal bridge at each cut, each named.
+    ''' </summary>
+    <TestMethod>
+    Public Sub ColumnFromPerimeterAcrossAWall_NamesItsThermalBridges()
+      ClickWallTool()
+      Click(0, 10)
+      Click(10, 10)
+      ClickFinishContextMenuItem()
+      ClickColumnTool()
+      VelmeMex.Tests.Abbreviations.ClickRibbonButton("ColumnCreateModeFromPerimeter")
+      Click({5, 10}, {6, 10}, {6, 9}, {5, 9}, {5, 10})
+      Dim names = bld.Elements.OfType(Of ThermalBridge).Select(Function(tb) tb.Name).ToList
+      Assert.AreEqual(2, names.Where(Function(n) n <> "").Distinct.Count, String.Join("|", names))
+    End Sub
+
     <TestMethod>
     Public Sub IfcExportOfTwoFloors_PutsEachRoomUnderItsOwnStorey()
       AddRoom(New Geometry.Point(0, 0), name:="Kitchen")

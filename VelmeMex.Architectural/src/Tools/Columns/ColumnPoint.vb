@@ -267,9 +267,12 @@ Namespace Tools.Columns
 
 			If building.ToolSettings.ColumnsAutoAddThermalBridges Then
 				Dim labeler As New Labeler(building)
-				Dim bridges = savedWalls.SelectMany(Function(sw) sw.GetThermalBridges(building))
-				' Same one-bridge-per-corner rule as in GetExtraChanges.
-				If bridges.Count = 2 AndAlso bridges.First.Polyline.GetCommonVertexes(bridges.Last.Polyline).Any Then bridges = bridges.Take(1)
+				Dim bridges = savedWalls.SelectMany(Function(sw) sw.GetThermalBridges(building)).ToList
+				bridges.ForEach(Sub(b) b.Name = labeler.GetNewThermalBridgeName)
+				Dim bridgeUpdater As New ThermalBridgeUpdater(building)
+				bridges.ForEach(Sub(b) bridgeUpdater.UpdateNewThermalBridge(b))
+				' Same naming, update and one-bridge-per-corner rule as in GetExtraChanges.
+				If bridges.Count = 2 AndAlso bridges.First.Polyline.GetCommonVertexes(bridges.Last.Polyline).Any Then bridges = bridges.Take(1).ToList
 				extraChanges.AddRange(UndoableChange.AddToList(building.Elements, bridges))
 			End If
 
