@@ -337,8 +337,9 @@ Namespace Elements
       Public ReadOnly Property FirstShadeAngleDegrees() As Integer
          Get
             ' Chooses by WinterShadeLine, so the angle comes from the same season as
-            ' FirstShadeLine.
-            Return If(WinterShadeLine IsNot Nothing, WinterShadeAngleDegrees, SummerShadeAngleDegrees)
+            ' FirstShadeLine. With no shade line in either season (NoShading, FullShading) it is
+            ' 0, as FirstShadeLine is Nothing.
+            Return If(WinterShadeLine IsNot Nothing, WinterShadeAngleDegrees, If(SummerShadeLine IsNot Nothing, SummerShadeAngleDegrees, 0))
          End Get
       End Property
 

@@ -46,5 +46,12 @@ Namespace Tests
     Assert.AreEqual(-1.0, result)
   End Sub
 
+  ''' <summary>
+  ''' A shading of direct values has no shade line in either season, so it has no shade angle.
+  ''' </summary>
+  <TestMethod()> Public Sub NoShadingHasNoFirstShadeAngle()
+    Assert.AreEqual(0, OverhangShading.NoShading(Nothing, 1, 1).FirstShadeAngleDegrees)
+  End Sub
+
 End Class
 End Namespace
