@@ -765,13 +765,13 @@ Public Class ProjectConverter : Inherits Projects.ProjectConverterBase
             NewCircuit.Cable.No = oRowView.Item("CABLE_NO").ToString
             NewCircuit.Cable.ManuallyFlag = CInt(oRowView.Item("CABLE_CALCMODE")) = 1
             NewCircuit.Cable.DUmax = CDbl(IIf(CDbl(oRowView.Item("DUPCMAX")) < 0.1, 0.2, CDbl(oRowView.Item("DUPCMAX"))))
-            NewCircuit.Cable.Grouping.PESeparateConductorCheck = CInt(oRowView.Item("PE_CONDUCTOR_FLAG")) = 1
             NewCircuit.Cable.InManuallyFlag = CInt(oRowView.Item("In_CALCMODE")) = 1
             NewCircuit.Cable.InUser = CDbl(oRowView.Item("In_User"))
 
             NewCircuit.Cable.Grouping = Grouping.FromString(oRowView.Item("GROUPING").ToString, oCable, oGroundingCable)
             NewCircuit.Cable.Grouping.CableType = GetCableType(CType(incomerCableType, CableTypeIndex))
             NewCircuit.Cable.Grouping.CablePoles = Poles
+            NewCircuit.Cable.Grouping.PESeparateConductorCheck = CInt(oRowView.Item("PE_CONDUCTOR_FLAG")) = 1
             NewCircuit.Cable.Grouping = GroupingHD384.FromOldGrouping(CType(NewCircuit.Cable.Grouping, Grouping))
             NewCircuit.Cable.NoOfParallel = CInt(oRowView.Item("NO_OF_CABL"))
 

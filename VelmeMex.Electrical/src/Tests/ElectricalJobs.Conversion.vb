@@ -53,5 +53,26 @@ Namespace Tests
             Assert.AreEqual(board.MainBusbar.Phases, busbar.Phases)
         End Sub
 
+        ''' <summary>
+        ''' A single-phase feeder row of an old project laid in a two-core cable, with its separate PE
+        ''' conductor flag clear (PE_CONDUCTOR_FLAG 0), converts into a circuit without one.
+        ''' </summary>
+        <TestMethod()> Public Sub OldFeederKeepsItsSeparatePEConductorFlag()
+            Dim converter As New ProjectConverter(VelmeMex.TSystem.UnitTestsUtil.TestDataFile("OldProject.mdb"), VelmeMex.Applications.Application.Current.FileExtension)
+            converter.ProjectData.Tables("Fortia").Select("COMMENTS = 'Sockets' AND PanelID = 1")(0)("NEW_CABLE_ID") = 21 ' NYM 2x2.5
+            Dim worker As New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}
+            AddHandler worker.ProgressChanged, Sub(s, e) CType(e.UserState, Projects.ProjectConverterBase.ProgressData).Processed = True
+            converter.Worker = worker
+            Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "Conversion_" & Guid.NewGuid.ToString("N"))
+            IO.Directory.CreateDirectory(folder)
+            Try
+                Dim project = CType(converter.ExportProject(folder, 1), ElectricalProject)
+                Dim feeder = CType(project.PPCNode.SubNodes.Single, Pinakas).AllCircuits.Single(Function(c) c.Load.Name = "Sockets")
+                Assert.IsFalse(feeder.Cable.Grouping.PESeparateConductorCheck)
+            Finally
+                IO.Directory.Delete(folder, True)
+            End Try
+        End Sub
+
     End Class
 End Namespace
