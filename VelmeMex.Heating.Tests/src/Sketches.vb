@@ -236,6 +236,17 @@ Public Class Sketches
         Assert.IsTrue(faces.All(Function(f) f.FaceCount > 0))
     End Sub
 
+    ''' <summary>An outdoor and an indoor unit head their legends with their models' catalogue numbers.</summary>
+    <TestMethod()>
+    Public Sub OutDoorAndInDoorUnitLegends_StartWithTheCatalogueNo()
+        Dim project = CType(TestBed.Current.project, HeatingProject)
+        Dim outdoor As New Heating.Elements.DXAirConditionerOutDoorUnit() With {.Name = "OU1", .Project = project,
+            .Model = New VelmeMex.Heating.Products.DXAirConditionerOutDoorUnitModel() With {.OU_Catalogue_No = "OU-35"}}
+        Dim indoor As New Heating.Elements.DXAirConditionerInDoorUnit() With {.Name = "IU1", .Project = project,
+            .Model = New VelmeMex.Heating.Products.DXAirConditionerInDoorUnitModel() With {.IU_Catalogue_No = "IU-35"}}
+        Assert.AreEqual("OU-35|IU-35", outdoor.LegendContents.First & "|" & indoor.LegendContents.First)
+    End Sub
+
     <TestMethod()>
     Public Sub TagTextAngle()
     End Sub

@@ -322,8 +322,9 @@ Namespace Elements
         End Property
 
         ''' <summary>
-        ''' Only split-system models carry catalogue numbers here. Any other model type gives "!!!",
-        ''' and a null number gives "-".
+        ''' Split-system models, and indoor-unit models here and outdoor-unit models in
+        ''' OutdoorUnitCatalogueNo, carry catalogue numbers. Any other model type, or no model,
+        ''' gives "!!!", and a null number gives "-".
         ''' </summary>
         Public ReadOnly Property IndoorUnitCatalogueNo As String
             Get
@@ -331,6 +332,8 @@ Namespace Elements
                     Case TypeOf Me.ProductModel Is DXAirConditionerSplitSystemModel
                         Dim mdl As DXAirConditionerSplitSystemModel = CType(Me.ProductModel, DXAirConditionerSplitSystemModel)
                         Return If(mdl?.IU_Catalogue_No, "-")
+                    Case TypeOf Me.ProductModel Is DXAirConditionerInDoorUnitModel
+                        Return If(CType(Me.ProductModel, DXAirConditionerInDoorUnitModel).IU_Catalogue_No, "-")
                     Case Else
                         Return "!!!"
                 End Select
@@ -343,6 +346,8 @@ Namespace Elements
                     Case TypeOf Me.ProductModel Is DXAirConditionerSplitSystemModel
                         Dim mdl As DXAirConditionerSplitSystemModel = CType(Me.ProductModel, DXAirConditionerSplitSystemModel)
                         Return If(mdl?.OU_Catalogue_No, "-")
+                    Case TypeOf Me.ProductModel Is DXAirConditionerOutDoorUnitModel
+                        Return If(CType(Me.ProductModel, DXAirConditionerOutDoorUnitModel).OU_Catalogue_No, "-")
                     Case Else
                         Return "!!!"
                 End Select
