@@ -54,4 +54,17 @@ Public Class UnderfloorDrySlab
     Assert.AreEqual(2, slab.Tiles.Count)
   End Sub
 
+  ''' <summary>
+  ''' Two equal tiles laid side by side, sharing a full edge, are each other's neighbours.
+  ''' </summary>
+  <TestMethod()>
+  Public Sub TilesSharingAnEdge_AreNeighbours()
+    Dim slab As New UFHSlab()
+    Dim first As New UFHTile(New VelmeMex.Geometry.Point(0, 0, 0), 0, Nothing) With {.Slab = slab}
+    Dim second As New UFHTile(New VelmeMex.Geometry.Point(0.6, 0, 0), 0, Nothing) With {.Slab = slab}
+    slab.Tiles.Add(first)
+    slab.Tiles.Add(second)
+    CollectionAssert.AreEqual({second}, slab.GetTileNeighbors(first))
+  End Sub
+
 End Class

@@ -519,14 +519,15 @@ Public Class UFHSlab
     Public Function GetTileNeighbors(ByVal tile As UFHTile) As List(Of UFHTile)
         Dim neighbors As New List(Of UFHTile)
         ' Each tile is treated as a circle of half its larger side. Example: two 1×1 tiles are
-        ' neighbours when centres are under 1.0 apart, so diagonal ones at 1.414 are not.
+        ' neighbours when centres are at most 1.0 apart, so side by side ones are and diagonal
+        ' ones at 1.414 are not.
         Dim rad1 As Double = System.Math.Max(tile.Width, tile.Depth) / 2
 
         For Each tl As UFHTile In Me.Tiles
             If tl IsNot tile Then
                 Dim rad2 As Double = System.Math.Max(tl.Width, tl.Depth) / 2
                 Dim d As Double = tile.Pt.Distance2D(tl.Pt)
-                If d < rad1 + rad2 Then
+                If d <= rad1 + rad2 Then
                     neighbors.Add(tl)
                 End If
             End If
