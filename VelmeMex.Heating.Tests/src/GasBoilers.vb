@@ -86,6 +86,26 @@ Imports Microsoft.VisualStudio.TestTools.UnitTesting
         StringAssert.StartsWith(boiler.TextInfo, "HB1" & vbCrLf & "!!!")
     End Sub
 
+    ''' <summary>
+    ''' A double pipe started from a second wall-hung boiler, with the tool that connected a first
+    ''' one, leaves from the second boiler.
+    ''' </summary>
+    <TestMethod()> Public Sub DoublePipeFromASecondBoiler_LeavesThatBoiler()
+        TestInitialize()
+        Dim first = AddWallhungBoiler(0, 0)
+        Dim second = AddWallhungBoiler(6, 0)
+        ClickTool("DoublePipe")
+        Click(first.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Single).First, Keys.None)
+        Click(2, 5)
+        ClickContextMenuItem("Ολοκλήρωση", "Finish")
+        Dim pipesOfFirst = bld.Elements.OfType(Of VelmeMex.Heating.Elements.ConnectionPipe).Count
+        Click(second.GetConnectionPoints(ConnectionPoint.Status.Indifferent, ConnectionPoint.Pairing.Single).First, Keys.None)
+        Click(4, 5)
+        ClickContextMenuItem("Ολοκλήρωση", "Finish")
+        Dim start = CType(bld.Elements.OfType(Of VelmeMex.Heating.Elements.ConnectionPipe).Skip(pipesOfFirst).First.Polyline.FirstVertex, VelmeMex.Geometry.Point)
+        Assert.AreEqual(6, start.X, 0.5)
+    End Sub
+
     Private Sub AssertPipePolyline(pipe As VelmeMex.Heating.Elements.ConnectionPipe, polylineString As String)
         ''"0,07500;0,05275;0,97000 0,07500;0,05275;0,82000"
         Dim e = pipe.Polyline.ToString

@@ -167,10 +167,11 @@ Namespace Tools
             Dim result = DialogResult.Cancel
 
             Dim generator = CType(element, HeatGenerator)
-            ' The form is built once, with the first generator clicked, and then reused for every
-            ' later generator this tool connects.
-            If _frmHeatGenConSettings Is Nothing Then
-                _frmHeatGenConSettings = New frmHeatGeneratorConnectionSettings(Me, generator)
+            ' The form is built for the generator clicked, and reused, with its last entries, while
+            ' this tool connects that generator again; another generator gets a form of its own.
+            If _frmHeatGenConSettings Is Nothing OrElse _frmHeatGenConSettings.Tag IsNot generator Then
+                _frmHeatGenConSettings?.Dispose()
+                _frmHeatGenConSettings = New frmHeatGeneratorConnectionSettings(Me, generator) With {.Tag = generator}
             End If
 
             ' Under unit tests no dialog is shown, so OK is assumed and the form's current
